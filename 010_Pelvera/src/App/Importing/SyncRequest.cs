@@ -1,0 +1,98 @@
+using System.Collections.Generic;
+using CallbackContracts;
+using __n9571a7e38acef1757c493517;
+
+namespace App.Importing
+{
+    public partial class SyncRequest
+    {
+        /// <summary>
+        /// Progress display and enabled state default to true, while recursion and retries default
+        /// to off and zero.
+        /// </summary>
+        bool showProgress = true;
+        bool isEnabled = true;
+        bool recursive;
+        int retries;
+        string title = string.Empty;
+        string summary = string.Empty;
+        double ratio;
+        /// <summary>
+        /// Result stays null until assigned, so readers must check before use.
+        /// </summary>
+        ItemInfo result;
+        ///<summary>
+        /// Initializes a new instance of the SyncRequest class. 
+        ///</summary>
+        public SyncRequest()
+        { }
+        /// <summary>
+        /// Envelope, Entries, Sources and Mappings read fields declared in another part of this
+        /// partial class; they may be null until set.
+        /// </summary>
+        public CallbackContracts.ImportContext Envelope
+        {
+            get { return pq; }
+            set { pq = value; }
+        }
+        public __n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe[] Entries
+        {
+            get { return po; }
+            set { po = value; }
+        }
+        public __n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe[] Sources
+        {
+            get { return pp; }
+            set { pp = value; }
+        }
+        /// <summary>
+        /// Mappings keys use CacheKey, so lookups depend on that type's equality rules.
+        /// </summary>
+        public System.Collections.Generic.Dictionary<__n9571a7e38acef1757c493517.CacheKey, System.Collections.Specialized.StringCollection> Mappings
+        {
+            get { return pr; }
+            set { pr = value; }
+        }
+        public ItemInfo Result
+        {
+            get { return result; }
+            set { result = value; }
+        }
+        public string Title
+        {
+            get { return title; }
+            set { title = value; }
+        }
+        public string Summary
+        {
+            get { return summary; }
+            set { summary = value; }
+        }
+
+        public double Ratio
+        {
+            get { return ratio; }
+            set { ratio = value; }
+        }
+        public int Retries
+        {
+            get { return retries; }
+            set { retries = value; }
+        }
+        public bool IsEnabled
+        {
+            get { return isEnabled; }
+            set { isEnabled = value; }
+        }
+        public bool ShowProgress
+        {
+            get { return showProgress; }
+            set { showProgress = value; }
+        }
+        public bool Recursive
+        {
+            get { return recursive; }
+            set { recursive = value; }
+        }
+    }
+}

@@ -1,0 +1,176 @@
+using System;
+using System.CodeDom.Compiler;
+using System.Data;
+
+namespace App.Models
+{
+	[GeneratedCode("System.Data.Design.TypedDataSetGenerator", "12.0.0.0")]
+	public partial class ChangeFilter : ExportContracts.SettingsRecord
+	{
+		internal ChangeFilter()
+		{
+			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Resources.Messages.deq());
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dep(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deo(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.den(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dem(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.del(), typeof(ChangeFilter.ChangedTypes), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.bxq(), typeof(string), "", MappingType.Attribute));
+		}
+
+		public DataTable Table
+		{
+			get
+			{
+				return this.__nfe022c77cf1889b12ae4fc92;
+			}
+		}
+
+		public bool IncludeAdded
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return false;
+				}
+				this.QcuuO = Resources.Messages.dep();
+				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.dep();
+				if (!value)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public bool IncludeModified
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return false;
+				}
+				this.QcuuO = Resources.Messages.deo();
+				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.deo();
+				if (!value)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public bool IncludeDeleted
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return false;
+				}
+				this.QcuuO = Resources.Messages.den();
+				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.den();
+				if (!value)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public bool IncludeMoved
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return false;
+				}
+				this.QcuuO = Resources.Messages.dem();
+				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.dem();
+				if (!value)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public string FilterText
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Resources.Messages.bxq();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+				}
+				return "";
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.bxq();
+				if (value == "")
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public ChangeFilter.ChangedTypes ChangedWithin
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return ChangeFilter.ChangedTypes.ThisWeek;
+				}
+				this.QcuuO = Resources.Messages.del();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (ChangeFilter.ChangedTypes)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return ChangeFilter.ChangedTypes.ThisWeek;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.del();
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+	}
+}

@@ -1,0 +1,1341 @@
+namespace App.Models {
+public partial class ContentTypeMapping:ExportContracts.SettingsRecord {
+/// <summary>
+/// Settings entry for one content type mapping, held as a row of the schema table built here.
+/// Properties find their column by the resource name passed to the DataColumn constructor, so a
+/// change to a column's name, type or mapping here must be matched in its property. Most setters
+/// store the property's default as DBNull, so reading an unset cell and reading a default give the
+/// same result.
+/// </summary>
+internal ContentTypeMapping() {
+    schemaTable=new System.Data.DataTable(Resources.Messages.czo());
+    System.Data.DataColumn column;
+    // Key column. Hidden mapping keeps it out of XML written from the table. The empty expression
+    // string makes it a plain stored column, not a computed one. The same holds for every column
+    // below.
+    column=new System.Data.DataColumn(Resources.Messages.cxk(),typeof(int),"",System.Data.MappingType.Hidden);
+    // With the ADO.NET defaults of seed 0 and step 1, rows added to the table get ids 0, 1, 2 and
+    // so on, without the caller setting them.
+    column.AutoIncrement=true;
+    schemaTable.Columns.Add(column);
+    // Columns are added in a fixed order, which sets their ordinals. Properties look columns up by
+    // name, so reordering does not change what they read, but it does change any access by
+    // ordinal.
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czn(),typeof(Pelvera.DocKIT.Controls.ContentTypeOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czm(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czl(),typeof(Pelvera.DocKIT.Controls.ContentTypeOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czk(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czj(),typeof(Pelvera.DocKIT.Controls.ContentApprovalStatusOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czi(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czh(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czg(),typeof(Pelvera.DocKIT.Controls.ContentApprovalStatusOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czf(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cze(),typeof(string),"",System.Data.MappingType.Attribute));
+    // Column order here does not follow property order. This bool column is read by
+    // IsCreatedDateLocked, and the next three belong to the modified-date group.
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cza(),typeof(bool),"",System.Data.MappingType.Attribute));
+    // Read by ModifiedDateUpdate. Its type must stay SystemDateUpdateOptions, the type that
+    // property casts to.
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyz(),typeof(Pelvera.DocKIT.Controls.SystemDateUpdateOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyy(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czd(),typeof(bool),"",System.Data.MappingType.Attribute));
+    // Read by CreatedDateUpdate, and the next column is read by CreatedDateFormula.
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czc(),typeof(Pelvera.DocKIT.Controls.SystemDateUpdateOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.czb(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyu(),typeof(bool),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyt(),typeof(Pelvera.DocKIT.Controls.SystemDateUpdateOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cys(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyx(),typeof(bool),"",System.Data.MappingType.Attribute));
+    // ModifiedByUpdate uses SystemDateUpdateOptions, as does CreatedByUpdate at the column two
+    // lines above. The retention, expiration, status and owner columns below use
+    // SystemUserUpdateOptions instead. Keep each column type equal to the type its property casts
+    // to.
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyw(),typeof(Pelvera.DocKIT.Controls.SystemDateUpdateOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyv(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyr(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyq(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cym(),typeof(bool),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyl(),typeof(Pelvera.DocKIT.Controls.SystemUserUpdateOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyk(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyp(),typeof(bool),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyo(),typeof(Pelvera.DocKIT.Controls.SystemUserUpdateOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyn(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyg(),typeof(bool),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyf(),typeof(Pelvera.DocKIT.Controls.SystemUserUpdateOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cye(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyj(),typeof(bool),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyi(),typeof(Pelvera.DocKIT.Controls.SystemUserUpdateOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyh(),typeof(string),"",System.Data.MappingType.Attribute));
+    // Two columns of the same enum type. This one is read by UserIdQueryType and the next by
+    // FallbackUserIdQueryType. Both default to BySharePointID.
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyb(),typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cya(),typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyd(),typeof(Pelvera.DocKIT.Importing.Model.FailSafeActionType),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyc(),typeof(string),"",System.Data.MappingType.Attribute));
+    // These two columns use Element mapping. When the table is written as XML, they become child
+    // elements, while every other visible column becomes an attribute.
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxz(),typeof(string),"",System.Data.MappingType.Element));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxy(),typeof(string),"",System.Data.MappingType.Element));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxx(),typeof(Pelvera.DocKIT.Importing.Model.MetadataOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxw(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxv(),typeof(string),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxu(),typeof(bool),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxt(),typeof(bool),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.dph(),typeof(Pelvera.DocKIT.Importing.Model.FillInFieldAppendType),"",System.Data.MappingType.Attribute));
+    // At this point "column" still refers to the key column, because every later column was added
+    // inline. Assigning "column" again before this line would change the key. With a primary key
+    // set, adding a row whose id duplicates an existing one throws ConstraintException.
+    schemaTable.PrimaryKey=new System.Data.DataColumn[] {column};
+    // Created once per instance. Lookup and Options return these same objects.
+    columnLookup=new ColumnLookup();
+    viewSettings=new ViewSettings();
+    }
+/// <summary>
+/// Returns the live table, not a copy. Columns or rows changed through it are seen by every
+/// property of this instance.
+/// </summary>
+internal System.Data.DataTable SchemaTable {
+    get {
+        return schemaTable;
+        }
+    }
+/// <summary>
+/// Pattern used by the properties below. The getter returns the default, here AllItems, without
+/// touching the row when __n454c6f140f66666ed64a6c90() returns false. Otherwise it returns the
+/// default when the cell is DBNull, and the stored value in any other case.
+/// </summary>
+public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
+    get {
+        // This check runs before QcuuO is set or the row is read, so a false result leaves QcuuO
+        // unchanged.
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems;
+        }
+        else {
+            // QcuuO is a single field shared by all accessors. Each accessor overwrites it just
+            // before use, so afterwards it names the column touched last.
+            QcuuO=Resources.Messages.czn();
+            // The cell is compared with the DBNull singleton. A stored default is kept as DBNull,
+            // so this branch also covers a value that was explicitly set to AllItems.
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.ContentTypeOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        // __n444fcef151d2d7ece3fc9587() is called before the column name is set and before the row
+        // is written. Every setter keeps this order.
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czn();
+        // AllItems is stored as DBNull rather than as the enum value. Example: setting ContentType
+        // to AllItems leaves the cell DBNull, and the getter then returns AllItems. If the default
+        // ever changes, the two getter returns and this comparison must change together. Otherwise
+        // setting the old default stores DBNull and reads back as the new one.
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// String variant of the pattern. A missing row state or a DBNull cell reads as "".
+/// </summary>
+public string ContentTypeName {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.czm();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                // The column is typed string, so ToString returns the stored text unchanged.
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czm();
+        // Only the exact empty string becomes DBNull. "" and an unset cell both read back as "".
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Same pattern as ContentType, on its own column. AllItems is the default and is stored as DBNull.
+/// </summary>
+public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems;
+        }
+        else {
+            QcuuO=Resources.Messages.czl();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.ContentTypeOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czl();
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string ParentContentTypeName {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.czk();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czk();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Default AllItems, stored as DBNull. SecondaryApprovalStatus follows the same rule on a separate
+/// column.
+/// </summary>
+public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems;
+        }
+        else {
+            QcuuO=Resources.Messages.czj();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czj();
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string ApprovalComment {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.czi();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czi();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string ApprovalReviewer {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.czh();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czh();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalStatus {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems;
+        }
+        else {
+            QcuuO=Resources.Messages.czg();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czg();
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string SecondaryApprovalComment {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.czf();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czf();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string ApprovalWorkflowName {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cze();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cze();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Bool variant of the pattern. Only true is stored in the cell. Setting false writes DBNull, and
+/// the getter maps DBNull back to false.
+/// </summary>
+public bool IsContentTypeHidden {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.czd();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                // The cast unboxes the stored object. The column is typed bool, so anything stored
+                // through this table is a bool.
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czd();
+        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Reads the column typed SystemDateUpdateOptions. DoNotUpdate is the default and is stored as
+/// DBNull.
+/// </summary>
+public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+        }
+        else {
+            QcuuO=Resources.Messages.czc();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czc();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Paired with CreatedDateUpdate. An empty formula is stored as DBNull and reads back as "".
+/// </summary>
+public string CreatedDateFormula {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.czb();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.czb();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Reads the bool column added right after the approval workflow column. Only true is stored.
+/// </summary>
+public bool IsCreatedDateLocked {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.cza();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cza();
+        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Same default rule as CreatedDateUpdate: DoNotUpdate reads back when the cell is DBNull.
+/// </summary>
+public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+        }
+        else {
+            QcuuO=Resources.Messages.cyz();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyz();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string ModifiedDateFormula {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cyy();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyy();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public bool IsModifiedDateLocked {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.cyx();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyx();
+        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Typed SystemDateUpdateOptions even though it belongs to the modified-by group. The cast must
+/// match the column type set in the constructor.
+/// </summary>
+public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedByUpdate {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+        }
+        else {
+            QcuuO=Resources.Messages.cyw();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyw();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string ModifiedByFormula {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cyv();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyv();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public bool IsModifiedByLocked {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.cyu();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyu();
+        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Same type and default rule as ModifiedByUpdate, on its own column.
+/// </summary>
+public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedByUpdate {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+        }
+        else {
+            QcuuO=Resources.Messages.cyt();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyt();
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string CreatedByFormula {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cys();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cys();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Unlike the other string properties, this getter casts to string instead of calling ToString.
+/// Both give the same result for a string column.
+/// </summary>
+public string DocumentNumberFormula {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cyr();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyr();
+        // The value is stored as given, with no mapping to DBNull. An empty string is kept as ""
+        // in the cell, so the row differs from an unset one even though both read back as "".
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Same storage rule as DocumentNumberFormula. The setter writes the value without mapping "" to
+/// DBNull.
+/// </summary>
+public string DocumentNumberPrefix {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cyq();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyq();
+        // Stored as given, so "" occupies the cell instead of leaving it DBNull.
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Only true is stored. False becomes DBNull.
+/// </summary>
+public bool IsDocumentNumberLocked {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.cyp();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyp();
+        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// From here on the update choices use SystemUserUpdateOptions. DoNotUpdate is the default and is
+/// stored as DBNull.
+/// </summary>
+public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+        }
+        else {
+            QcuuO=Resources.Messages.cyo();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyo();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Paired with RetentionUpdate. "" is stored as DBNull.
+/// </summary>
+public string RetentionFormula {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cyn();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyn();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public bool IsRetentionLocked {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.cym();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cym();
+        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Same rule as RetentionUpdate, on the expiration column.
+/// </summary>
+public Pelvera.DocKIT.Controls.SystemUserUpdateOptions ExpirationUpdate {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+        }
+        else {
+            QcuuO=Resources.Messages.cyl();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyl();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string ExpirationFormula {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cyk();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyk();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public bool IsExpirationLocked {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.cyj();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyj();
+        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Same rule as RetentionUpdate, on the status column.
+/// </summary>
+public Pelvera.DocKIT.Controls.SystemUserUpdateOptions StatusUpdate {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+        }
+        else {
+            QcuuO=Resources.Messages.cyi();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyi();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string StatusFormula {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cyh();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyh();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public bool IsStatusLocked {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.cyg();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyg();
+        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Same rule as RetentionUpdate, on the owner column. There is no matching lock flag for the owner
+/// in this class.
+/// </summary>
+public Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+        }
+        else {
+            QcuuO=Resources.Messages.cyf();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+            }
+            else {
+                return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyf();
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+public string OwnerFormula {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cye();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cye();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// The default UseDefault is stored as DBNull. Any other action is stored as the enum value.
+/// </summary>
+public Pelvera.DocKIT.Importing.Model.FailSafeActionType FailSafeAction {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+        }
+        else {
+            QcuuO=Resources.Messages.cyd();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+            }
+            else {
+                return (Pelvera.DocKIT.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyd();
+        if (value==Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Paired with FailSafeAction. "" is stored as DBNull and reads back as "".
+/// </summary>
+public string FailSafeValue {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cyc();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyc();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// BySharePointID is the default for both user id query properties and is stored as DBNull. The two
+/// properties use separate columns, so setting one leaves the other unchanged.
+/// </summary>
+public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQueryType {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
+        }
+        else {
+            QcuuO=Resources.Messages.cyb();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
+            }
+            else {
+                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cyb();
+        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// A separate column from UserIdQueryType. An unset cell reads as BySharePointID, the same default
+/// as the primary query type.
+/// </summary>
+public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType FallbackUserIdQueryType {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
+        }
+        else {
+            QcuuO=Resources.Messages.cya();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID;
+            }
+            else {
+                return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cya();
+        if (value==Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.BySharePointID) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Element-mapped column, written as a child element in XML output. "" is stored as DBNull.
+/// </summary>
+public string MetadataXmlElement {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cxz();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cxz();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Element-mapped like MetadataXmlElement, with the same "" to DBNull rule.
+/// </summary>
+public string MetadataXmlRoot {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cxy();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cxy();
+        if (value=="") __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// ImportAll is the default and is stored as DBNull.
+/// </summary>
+public Pelvera.DocKIT.Importing.Model.MetadataOptions MetadataImportOptions {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+        }
+        else {
+            QcuuO=Resources.Messages.cxx();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+            }
+            else {
+                return (Pelvera.DocKIT.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cxx();
+        if (value==Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// The setter stores the value as given, so "" is kept rather than turned into DBNull. The getter
+/// still returns "" for either case.
+/// </summary>
+public string MetadataSourceName {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cxw();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cxw();
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Same storage rule as MetadataSourceName.
+/// </summary>
+public string MetadataTargetName {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return "";
+        }
+        else {
+            QcuuO=Resources.Messages.cxv();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return "";
+            }
+            else {
+                return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cxv();
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Only true is stored. False becomes DBNull.
+/// </summary>
+public bool IsMetadataImportEnabled {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.cxu();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cxu();
+        if (value==false) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// The getter maps DBNull to false, but the setter writes false as an actual value. Reads give
+/// false either way, while a cell set to false is no longer DBNull and appears in XML output.
+/// </summary>
+public bool IsMetadataOverwriteEnabled {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return false;
+        }
+        else {
+            QcuuO=Resources.Messages.cxt();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return false;
+            }
+            else {
+                return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.cxt();
+        // Written without the default-to-DBNull mapping the other bool setters use.
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// UseSharePointDefault is the default and is stored as DBNull. Its column is the last one added in
+/// the constructor.
+/// </summary>
+public Pelvera.DocKIT.Importing.Model.FillInFieldAppendType FillInFieldAppendMode {
+    get {
+        if (__n454c6f140f66666ed64a6c90()==false) {
+            return Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
+        }
+        else {
+            QcuuO=Resources.Messages.dph();
+            if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
+                return Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
+            }
+            else {
+                return (Pelvera.DocKIT.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+            }
+        }
+    set {
+        __n444fcef151d2d7ece3fc9587();
+        QcuuO=Resources.Messages.dph();
+        if (value==Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        else
+        __nbfcebf0c7665626a77e0be88[QcuuO]=value;
+        }
+    }
+/// <summary>
+/// Returns the ColumnLookup created in the constructor, the same object on every call.
+/// </summary>
+public ColumnLookup Lookup {
+    get {
+        return columnLookup;
+        }
+    }
+/// <summary>
+/// Returns the ViewSettings created in the constructor, the same object on every call.
+/// </summary>
+public ViewSettings Options {
+    get {
+        return viewSettings;
+        }
+    }
+}
+}

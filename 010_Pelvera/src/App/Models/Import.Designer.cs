@@ -1,0 +1,214 @@
+namespace App.Models {
+    /// <summary>
+    ///Represents a strongly typed in-memory cache of data.
+    ///</summary>
+    public class SettingEntry : ExportContracts.SettingsRecord {
+        internal SettingEntry() {
+            this.__nfe022c77cf1889b12ae4fc92 = new System.Data.DataTable(Resources.Messages.dew());
+            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.dev(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.deu(), typeof(string), global::System.String.Empty, System.Data.MappingType.Attribute));
+        }
+        
+        /// <summary>
+        ///The managed table.
+        ///</summary>
+        public System.Data.DataTable Table {
+            get {
+                return this.__nfe022c77cf1889b12ae4fc92;
+            }
+        }
+        
+        public string Key {
+            get {
+                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                    return global::System.String.Empty;
+                }
+                else {
+                    QcuuO = Resources.Messages.dev();
+                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                        return global::System.String.Empty;
+                    }
+                    else {
+                        return this.__nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    }
+                }
+            }
+            set {
+                this.__n444fcef151d2d7ece3fc9587();
+                QcuuO = Resources.Messages.dev();
+                if ((global::System.String.Empty.Equals(value) == true)) {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = global::System.DBNull.Value;
+                }
+                else {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        public string Value {
+            get {
+                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                    return global::System.String.Empty;
+                }
+                else {
+                    QcuuO = Resources.Messages.deu();
+                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                        return global::System.String.Empty;
+                    }
+                    else {
+                        return this.__nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+                    }
+                }
+            }
+            set {
+                this.__n444fcef151d2d7ece3fc9587();
+                QcuuO = Resources.Messages.deu();
+                if ((global::System.String.Empty.Equals(value) == true)) {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = global::System.DBNull.Value;
+                }
+                else {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+    }
+
+    /// <summary>
+    ///Represents a strongly typed in-memory cache of data.
+    ///</summary>
+    public class ConfigOptions : ExportContracts.SettingsRecord {
+        private ExtraData extras;
+
+        internal ConfigOptions() {
+            this.__nfe022c77cf1889b12ae4fc92 = new System.Data.DataTable(Resources.Messages.det());
+            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.czv(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.czu(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.des(), typeof(bool), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(Resources.Messages.der(), typeof(int), global::System.String.Empty, System.Data.MappingType.Attribute));
+            this.extras = new ExtraData();
+        }
+        
+        /// <summary>
+        ///The managed table.
+        ///</summary>
+        internal System.Data.DataTable Table {
+            get {
+                return this.__nfe022c77cf1889b12ae4fc92;
+            }
+        }
+
+        public ExtraData Extras {
+            get {
+                return this.extras;
+            }
+        }
+        
+        public bool IsEnabled {
+            get {
+                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                    return true;
+                }
+                else {
+                    QcuuO = Resources.Messages.des();
+                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                        return true;
+                    }
+                    else {
+                        return ((bool)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                    }
+                }
+            }
+            set {
+                this.__n444fcef151d2d7ece3fc9587();
+                QcuuO = Resources.Messages.des();
+                if ((value == false)) {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+                else {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        public int Level {
+            get {
+                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                    return 1;
+                }
+                else {
+                    QcuuO = Resources.Messages.der();
+                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                        return 1;
+                    }
+                    else {
+                        return ((int)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                    }
+                }
+            }
+            set {
+                this.__n444fcef151d2d7ece3fc9587();
+                QcuuO = Resources.Messages.der();
+                if ((value == 1)) {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+                else {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+
+        public bool IsVisible {
+            get {
+                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                    return false;
+                }
+                else {
+                    QcuuO = Resources.Messages.czv();
+                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                        return false;
+                    }
+                    else {
+                        return ((bool)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                    }
+                }
+            }
+            set {
+                this.__n444fcef151d2d7ece3fc9587();
+                QcuuO = Resources.Messages.czv();
+                if ((value == false)) {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+                else {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        public bool IsActive {
+            get {
+                if ((this.__n454c6f140f66666ed64a6c90() == false)) {
+                    return true;
+                }
+                else {
+                    QcuuO = Resources.Messages.czu();
+                    if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[QcuuO]) == true)) {
+                        return true;
+                    }
+                    else {
+                        return ((bool)(this.__nbfcebf0c7665626a77e0be88[QcuuO]));
+                    }
+                }
+            }
+            set {
+                this.__n444fcef151d2d7ece3fc9587();
+                QcuuO = Resources.Messages.czu();
+                if ((value == false)) {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+                else {
+                    this.__nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+    }
+}

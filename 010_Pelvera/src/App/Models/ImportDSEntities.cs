@@ -1,0 +1,781 @@
+using System;
+using System.Data;
+using ExportContracts;
+using Resources;
+using Pelvera.DocKIT.Importing.Model;
+using Pelvera.DocKIT.Importing;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+using Microsoft.SharePoint.Client;
+
+namespace App.Models {
+
+    //Strongly Typed Dataset for ImportSetting----------------------------------------------------
+
+    ///<summary>
+    ///Represents an object which is used to represent the settings to be used during import
+    ///</summary>
+    public class MetadataImportSettings : SettingsRecord {
+
+        /// <summary>
+        /// Builds an empty table with a fixed column layout. The accessors below look columns up by
+        /// the same Messages keys, so a column added here needs its key to match the one its
+        /// accessor uses.
+        /// </summary>
+        internal MetadataImportSettings() {
+            // The table name comes from Messages.ddq() and is fixed for every instance.
+            __nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.ddq());
+
+            //define the table structure
+            DataColumn column = new DataColumn(Messages.ddr(), System.Type.GetType("System.Int32"), "", MappingType.Hidden);
+            // Each added row gets the next Int32 in the column, so callers never supply this
+            // value.
+            column.AutoIncrement = true;
+            // This column is added first and later becomes the primary key. DataTable then rejects
+            // a second row with the same number.
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(column);
+
+            // ColumnName and ColumnTitle are the only Element-mapped columns. In the XML form of
+            // the table they are child elements, while the others are attributes. Changing a
+            // MappingType changes that XML shape.
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxz(), System.Type.GetType("System.String"), "", MappingType.Element));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxy(), System.Type.GetType("System.String"), "", MappingType.Element));
+
+            // The enum-typed columns hold boxed enum values. The getters unbox them with a direct
+            // cast to the same enum type.
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxx(), typeof(Pelvera.DocKIT.Importing.Model.MetadataOptions), "", MappingType.Attribute));
+
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxw(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddp(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dph(), typeof(Pelvera.DocKIT.Importing.Model.FillInFieldAppendType), "", MappingType.Attribute));
+
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cya(), typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddm(), typeof(Pelvera.DocKIT.Importing.Model.FailSafeActionType), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddo(), typeof(Pelvera.DocKIT.Importing.Model.ColumnMappingOptions), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxt(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddl(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+
+            //set the default key column
+            __nfe022c77cf1889b12ae4fc92.PrimaryKey = new System.Data.DataColumn[] { column };
+            
+            // create related objects
+            eh = new FileNameTable();
+            // eh and ei are created once here. ImportProfiles and FieldMappings hand out these
+            // same instances.
+            ei = new EntryTable();
+        }
+
+        /// <summary>
+        /// Returns the live table itself, so changes a caller makes to it show up in every accessor
+        /// of this object.
+        /// </summary>
+        internal DataTable Table {
+            get {
+                return __nfe022c77cf1889b12ae4fc92;
+            }
+        }
+
+        ///<summary>get/set the name of the column</summary>
+        public string ColumnName
+        {
+            // The pattern for every accessor: if __n454c6f140f66666ed64a6c90() is false, the
+            // getter returns the default without indexing __nbfcebf0c7665626a77e0be88.
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return "";
+                // QcuuO is an instance field reused by every accessor. It is always assigned right
+                // before the indexer reads or writes with it.
+                QcuuO = Messages.cxz();
+
+                // DBNull stands for "not set" and reads back as "". Both a stored "" and an unset
+                // cell give the same result.
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return "";
+                else
+                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                // Setters call __n444fcef151d2d7ece3fc9587() before touching
+                // __nbfcebf0c7665626a77e0be88. Keep that call ahead of the indexer.
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.cxz();
+
+                // "" is stored as DBNull, so the empty string never appears in the cell. Reading
+                // it back still gives "".
+                if(value == "")
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the title of the column</summary>
+        public string ColumnTitle
+        {
+            get
+            {
+                if (!__n454c6f140f66666ed64a6c90()) return "";
+                QcuuO = Messages.cxy();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return "";
+                else
+                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.cxy();
+
+                if(value == "")
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set how the metadata is imported</summary>
+        public Pelvera.DocKIT.Importing.Model.MetadataOptions MetadataImportOption
+        {
+            get {
+                // When nothing is set, ImportAll is the value.
+                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+                QcuuO = Messages.cxx();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+                else
+                    return (Pelvera.DocKIT.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.cxx();
+
+                // The default is never stored. Setting ImportAll clears the cell to DBNull, and
+                // the getter maps DBNull back to ImportAll, so the round trip holds. The other
+                // enum setters follow the same rule with their own default.
+                if (value == Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the name of the attribute</summary>
+        public string AttributeName
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return "";
+                QcuuO = Messages.cxw();
+
+                // DBNull is checked before the (string) cast, so an unset cell never reaches the
+                // cast.
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return "";
+                else
+                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.cxw();
+                // Unlike ColumnName, the value is stored as given, so "" is kept as "" and not
+                // turned into DBNull. The getter returns "" for both cases. The same holds for
+                // AttributeValue and AttributeNamespace.
+                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the value of the attribute</summary>
+        public string AttributeValue
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return "";
+                QcuuO = Messages.cxv();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return "";
+                else
+                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.cxv();
+                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the namespace of the attribute</summary>
+        public string AttributeNamespace
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return "";
+                QcuuO = Messages.ddp();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return "";
+                else
+                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.ddp();
+                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set how values are appended to fill-in fields</summary>
+        public Pelvera.DocKIT.Importing.Model.FillInFieldAppendType FillInAppendMode
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
+                QcuuO = Messages.dph();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
+                else
+                    return (Pelvera.DocKIT.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dph();
+
+                // AlwaysAddNewValues is the default here and is stored as DBNull.
+                if (value == Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the column mapping option</summary>
+        public Pelvera.DocKIT.Importing.Model.ColumnMappingOptions ColumnMappingMode
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.DocKIT.Importing.Model.ColumnMappingOptions.UseDefault;
+                QcuuO = Messages.ddo();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return Pelvera.DocKIT.Importing.Model.ColumnMappingOptions.UseDefault;
+                else
+                    return (Pelvera.DocKIT.Importing.Model.ColumnMappingOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.ddo();
+
+                // UseDefault is kept as DBNull and read back as UseDefault.
+                if (value == Pelvera.DocKIT.Importing.Model.ColumnMappingOptions.UseDefault)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set how user ids are queried</summary>
+        public Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType UserIdQuery
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
+                QcuuO = Messages.cya();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity;
+                else
+                    return (Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.cya();
+
+                // Identity is the default user id query and is never written to the cell.
+                if (value == Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.Identity)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the fail-safe action</summary>
+        public Pelvera.DocKIT.Importing.Model.FailSafeActionType FailSafeAction
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+                QcuuO = Messages.ddn();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+                else
+                    return (Pelvera.DocKIT.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.ddm();
+
+                if (value == Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set whether the value is imported</summary>
+        public bool ShouldImport
+        {
+            get {
+                try
+                {
+                    // Any exception in this block, not only a missing column, makes the getter
+                    // return true.
+                    if (!__n454c6f140f66666ed64a6c90()) return true;
+                    QcuuO = Messages.ddl();
+
+                    // An unset cell means true. Only an explicitly stored false turns import off.
+                    if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                        return true;
+                    else
+                        return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+                catch 
+                {
+                    //if the column does not exist - probably from a previous
+                    //version - send true
+                    return true;
+                }
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.ddl();
+                // Both true and false are stored as given. There is no way to clear the cell back
+                // to DBNull through this setter.
+                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set whether existing values are overwritten</summary>
+        public bool ShouldOverwrite
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return true;
+                QcuuO = Messages.cxt();
+
+                // As with ShouldImport, unset reads as true.
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return true;
+                else
+                    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.cxt();
+                // Stored as given, like ShouldImport. Once set, the cell keeps a real boolean.
+                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>Gets the related column lookup of these settings</summary>
+        public ColumnLookup Mappings
+        {
+            get {
+                return YRzw9Z;
+            }
+        }
+
+        ///<summary>Gets the related entry table of these settings</summary>
+        public EntryTable FieldMappings
+        {
+            get {
+                return ei;
+            }
+        }
+
+        ///<summary>Gets the related file name table of these settings</summary>
+        public FileNameTable ImportProfiles
+        {
+            get {
+                return eh;
+            }
+        } 
+    }
+
+    //Strongly Typed Dataset for DocumentImportSettings----------------------------------------------------
+
+    ///<summary>
+    ///Represents an object which is used to represents the settings to be used for document import
+    ///</summary>
+    public partial class ImportOptions : SettingsRecord {
+
+        /// <summary>
+        /// This table has no key or auto-increment column. Its column order and the keys used by
+        /// the accessors must stay in step.
+        /// </summary>
+        internal ImportOptions() {
+            // The table name comes from Messages.dcu().
+            __nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.dcu());
+
+            //define the table structure
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcs(), typeof(ExistingFileSettingsOptions), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcr(), typeof(CheckedOutUserOptions), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcq(), typeof(DocumentStatusOptions), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcb(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            // MajorVersion is an Int32 column and MaxFileSize an Int64 column. Their getters cast
+            // to int and long, which must match these types exactly or the unboxing throws.
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcp(), System.Type.GetType("System.Int32"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dco(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcn(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cqv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcm(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            // Int64 column. MaxFileSize unboxes it with (long).
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcl(), System.Type.GetType("System.Int64"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dct(), typeof(CheckinCommentsOptions), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dck(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dcj(), System.Type.GetType("System.String"), "", MappingType.Attribute));
+        }
+
+        /// <summary>
+        /// The live table, not a copy.
+        /// </summary>
+        internal DataTable Table {
+            get {
+                return __nfe022c77cf1889b12ae4fc92;
+            }
+        }
+
+        ///<summary>get/set the check-in comments option</summary>
+        public CheckinCommentsOptions CheckinComments
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return CheckinCommentsOptions.None;
+                QcuuO = Messages.dct();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return CheckinCommentsOptions.None;
+                else
+                    return (CheckinCommentsOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dct();
+
+                // None is the default and is stored as DBNull.
+                if (value == CheckinCommentsOptions.None)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set how existing files are handled</summary>
+        public ExistingFileSettingsOptions ExistingFileSettings
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return ExistingFileSettingsOptions.DontOverwrite;
+                QcuuO = Messages.dcs();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return ExistingFileSettingsOptions.DontOverwrite;
+                else
+                    return (ExistingFileSettingsOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dcs();
+
+                // DontOverwrite is the default. An unset cell reads as DontOverwrite.
+                if (value == ExistingFileSettingsOptions.DontOverwrite)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set how the checked out user is handled</summary>
+        public CheckedOutUserOptions CheckedOutUser
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return CheckedOutUserOptions.LeaveAsIs;
+                QcuuO = Messages.dcr();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return CheckedOutUserOptions.LeaveAsIs;
+                else
+                    return (CheckedOutUserOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dcr();
+
+                // LeaveAsIs is never stored. It reads back from DBNull.
+                if (value == CheckedOutUserOptions.LeaveAsIs)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the status of the imported document</summary>
+        public DocumentStatusOptions DocumentStatus
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return DocumentStatusOptions.CheckOut;
+                QcuuO = Messages.dcq();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return DocumentStatusOptions.CheckIn;
+                else
+                    return (DocumentStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dcq();
+
+                if (value == DocumentStatusOptions.CheckIn)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the title</summary>
+        public string Title
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return "";
+                QcuuO = Messages.dcb();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return "";
+                else
+                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dcb();
+
+                // "" clears the cell, and an unset cell reads as "".
+                if(value == "")
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the major version</summary>
+        public int MajorVersion
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return 0;
+                QcuuO = Messages.dcp();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return 0;
+                else
+                {
+                    int majorVersion;
+                    // The cell is an Int32 column, so this unboxing cast holds for any stored
+                    // value.
+                    majorVersion = (int) __nbfcebf0c7665626a77e0be88[QcuuO];
+                    return majorVersion;
+                }
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dcp();
+
+                // Zero and negative values clear the cell, and the getter then gives 0. For
+                // example, setting -3 reads back as 0 and setting 4 reads back as 4.
+                if (value <= 0) 
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set whether the document is imported as a major version</summary>
+        public bool IsMajorVersion
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return false;
+                QcuuO = Messages.dco();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return false;
+                else
+                    return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dco();
+
+                // Only true is ever stored. false clears the cell, which reads back as false.
+                if (value == false) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                } else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = true;
+                }
+            }
+        }
+
+        ///<summary>get/set whether the document is checked in</summary>
+        public bool IsCheckedIn
+        {
+            get {
+                try
+                {
+                    // Any exception here yields false, the same value an unset cell gives.
+                    if (!__n454c6f140f66666ed64a6c90()) return false;
+                    QcuuO = Messages.dcn();
+
+                    if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                        return false;
+                    else
+                        return (bool)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+                catch 
+                {
+                    //if the column does not exist - probably from a previous
+                    //version - send false
+                    return false;
+                }
+            }
+            // Stores true and false as given. Unlike IsMajorVersion, false is kept as a real
+            // value.
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dcn();
+                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the content type</summary>
+        public string ContentType
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return "";
+                QcuuO = Messages.cqv();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return "";
+                else
+                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.cqv();
+
+                // "" is stored as DBNull and reads back as "".
+                if(value == "")
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the default folder</summary>
+        public string DefaultFolder
+        {
+            get {
+                // When unset, the value is Messages.ckh(), not "". It is the only string property
+                // here whose default is not empty.
+                if (!__n454c6f140f66666ed64a6c90()) return Messages.ckh();
+                QcuuO = Messages.dcm();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return Messages.ckh();
+                else
+                    return (string)__nbfcebf0c7665626a77e0be88[QcuuO];
+            }
+            // Stored as given. Setting "" keeps "" and does not fall back to Messages.ckh(). Only
+            // DBNull brings that default back.
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dcm();
+                __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the maximum file size</summary>
+        public long MaxFileSize
+        {
+            get {
+                // 1 is the fallback for the unset case, the unavailable case and any exception.
+                long maxFileSize = 1;
+                try
+                {
+                    if (!__n454c6f140f66666ed64a6c90()) return maxFileSize;
+                    QcuuO = Messages.dcl();
+
+                    if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                        return maxFileSize;
+                    else
+                        maxFileSize = (long)__nbfcebf0c7665626a77e0be88[QcuuO];
+                }
+                catch
+                {
+                    // Any failure while reading, such as an unboxing error, also gives 1.
+                    maxFileSize = 1;
+                }
+                return maxFileSize;
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dcl();
+
+                // Zero and negative values clear the cell, which then reads back as 1, not 0. For
+                // example, setting 0 gives 1 and setting 2048 gives 2048.
+                if (value <= 0)
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the target path</summary>
+        public string TargetPath
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return "";
+                QcuuO = Messages.dck();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return "";
+                else
+                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dck();
+
+                // "" is kept as DBNull. TargetPath reads back "" either way.
+                if(value == "")
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+        ///<summary>get/set the source path</summary>
+        public string SourcePath
+        {
+            get {
+                if (!__n454c6f140f66666ed64a6c90()) return "";
+                QcuuO = Messages.dcj();
+
+                if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    return "";
+                else
+                    return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = Messages.dcj();
+
+                // "" clears the cell, and an unset SourcePath reads as "".
+                if(value == "")
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
+                else
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+            }
+        }
+
+    } //end class ImportOptions
+
+    //end typed dataset ImportSetting
+} //end namespace App.Models

@@ -1,0 +1,102 @@
+using ExportContracts;
+using Resources;
+using System;
+using System.Data;
+
+namespace App.Models
+{
+	/// <summary>
+	/// One row of table cxd holding three boolean options, each mapped as an XML attribute.
+	/// </summary>
+	public class ImportOptionsTable : SettingsRecord
+	{
+		internal ImportOptionsTable()
+		{
+			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.cxd());
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxc(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxb(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxa(), typeof(bool), "", MappingType.Attribute));
+		}
+		internal DataTable Table
+		{
+			get
+			{
+				return this.__nfe022c77cf1889b12ae4fc92;
+			}
+		}
+		/// <summary>
+		/// Reads true when there is no row or the value is DBNull, so an unset option means
+		/// allowed. It is false only when false was stored. The setter calls
+		/// __n444fcef151d2d7ece3fc9587 first and writes the value in both branches.
+		/// </summary>
+		public bool AllowOverwrite
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return true;
+				}
+				this.QcuuO = Messages.cxc();
+				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cxc();
+				if (!value)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		public bool AllowAppend
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return true;
+				}
+				this.QcuuO = Messages.cxb();
+				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cxb();
+				if (!value)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		public bool AllowDelete
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return true;
+				}
+				this.QcuuO = Messages.cxa();
+				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cxa();
+				if (!value)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+	}
+}

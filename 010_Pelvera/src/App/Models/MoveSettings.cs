@@ -1,0 +1,250 @@
+using System;
+using System.Data;
+using System.Runtime.CompilerServices;
+using ExportContracts;
+using Resources;
+
+namespace App.Models
+{
+    public partial class MoveSettings : SettingsRecord
+    {
+        /// <summary>
+        /// Builds a five-column table; every column is an XML attribute. Each property looks up its
+        /// column by the same Messages key used here, so the two must stay in step.
+        /// </summary>
+        internal MoveSettings()
+        {
+            __nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.cwm());
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwl(), typeof(System.String), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwk(), typeof(MoveSettings.MoveOptions), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwj(), typeof(System.Boolean), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwi(), typeof(System.Boolean), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwh(), typeof(System.Boolean), "", MappingType.Attribute));
+
+        }
+        /// <summary>
+        /// Hands out the table this object holds, so changes made through it affect what the
+        /// properties read.
+        /// </summary>
+        public DataTable Table { get { return __nfe022c77cf1889b12ae4fc92; } }
+        public System.String Name
+        {
+            get
+            {
+                // If this base check fails, no row is read and the default is returned.
+                if (base.__n454c6f140f66666ed64a6c90())
+                {
+
+                    // QcuuO is shared by every accessor, so each one sets its own key just before
+                    // indexing the row.
+                    QcuuO = Messages.cwl();
+
+                    // DBNull means the value was never set or was cleared, and the AppPaths value
+                    // stands in.
+                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    {
+                        return AppPaths.__nd5cd44803e992bab0b06305a();
+                    }
+                    else
+                    {
+                        return __nbfcebf0c7665626a77e0be88[QcuuO].ToString(); // Name
+                    }
+
+                }
+                else
+                {
+                    return AppPaths.__nd5cd44803e992bab0b06305a();
+                }
+            }
+            set
+            {
+                base.__n444fcef151d2d7ece3fc9587();
+
+                QcuuO = Messages.cwl();
+
+
+                // An empty name is stored as DBNull, so the getter falls back to the AppPaths
+                // value rather than returning "".
+                if (value == "")
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+                }
+                else
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+
+
+            }
+        }
+        public MoveSettings.MoveOptions MoveMode
+        {
+            get
+            {
+                if (base.__n454c6f140f66666ed64a6c90())
+                {
+
+                    QcuuO = Messages.cwk();
+
+                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    {
+                        return MoveOptions.DoNotMove;
+                    }
+                    else
+                    {
+                        // The column is typed MoveOptions, so the stored object unboxes directly
+                        // to the enum.
+                        return (MoveSettings.MoveOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]); // MoveMode
+                    }
+
+                }
+                else
+                {
+                    return MoveOptions.DoNotMove;
+                }
+            }
+            set
+            {
+                base.__n444fcef151d2d7ece3fc9587();
+
+                QcuuO = Messages.cwk();
+
+
+                // Zero is stored as DBNull, and the getter reads DBNull back as DoNotMove.
+                if ((int)(value) == 0)
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = DBNull.Value;
+                }
+                else
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+
+
+            }
+        }
+        public System.Boolean Enabled
+        {
+            get
+            {
+                if (base.__n454c6f140f66666ed64a6c90())
+                {
+
+                    QcuuO = Messages.cwj();
+
+                    // An unset column reads as true, so a missing value enables this option.
+                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    {
+                        return true;
+                    }
+                    else
+                    {
+                        return (System.Boolean)(__nbfcebf0c7665626a77e0be88[QcuuO]); // Enabled
+                    }
+
+                }
+                else
+                {
+                    return true;
+                }
+            }
+            set
+            {
+                base.__n444fcef151d2d7ece3fc9587();
+
+                QcuuO = Messages.cwj();
+
+                // True and false are both written as given; only a column never set reads as the
+                // default true.
+                if ((Boolean)(value) == false)
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+                else
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        public System.Boolean ShowPrompt
+        {
+            get
+            {
+                if (base.__n454c6f140f66666ed64a6c90())
+                {
+
+                    QcuuO = Messages.cwi();
+
+                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    {
+                        return true;
+                    }
+                    else
+                    {
+                        return (System.Boolean)(__nbfcebf0c7665626a77e0be88[QcuuO]); // ShowPrompt
+                    }
+
+                }
+                else
+                {
+                    return true;
+                }
+            }
+            set
+            {
+                base.__n444fcef151d2d7ece3fc9587();
+
+                QcuuO = Messages.cwi();
+
+                if ((Boolean)(value) == false)
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+                else
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        public System.Boolean ExtraOption
+        {
+            get
+            {
+                if (base.__n454c6f140f66666ed64a6c90())
+                {
+
+                    QcuuO = Messages.cwh();
+
+                    if (DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
+                    {
+                        return true;
+                    }
+                    else
+                    {
+                        return (System.Boolean)(__nbfcebf0c7665626a77e0be88[QcuuO]); // ExtraOption
+                    }
+
+                }
+                else
+                {
+                    return true;
+                }
+            }
+            set
+            {
+                base.__n444fcef151d2d7ece3fc9587();
+
+                QcuuO = Messages.cwh();
+
+                if ((Boolean)(value) == false)
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+                else
+                {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+    }
+}

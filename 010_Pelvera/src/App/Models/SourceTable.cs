@@ -1,0 +1,303 @@
+using ExportContracts;
+using Resources;
+using System;
+using System.Data;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+using Pelvera.Windows.Application.Text;
+
+namespace App.Models
+{
+	/// <summary>
+	/// One row of table cwz with string, bool and enum attributes. Columns is a separate
+	/// FileNameListTable created alongside and is not part of this DataTable.
+	/// </summary>
+	public class SourceTable : SettingsRecord
+	{
+		private FileNameListTable columns;
+
+		internal SourceTable()
+		{
+			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Messages.cwz());
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.coh(), typeof(string), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwy(), typeof(string), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwt(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwr(), typeof(string), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwq(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cws(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwp(), typeof(StsProvider), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.Ю(), typeof(SPAuthenticationMode), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cwx(), typeof(string), "", MappingType.Attribute));
+			this.columns = new FileNameListTable();
+		}
+		internal DataTable Table
+		{
+			get
+			{
+				return this.__nfe022c77cf1889b12ae4fc92;
+			}
+		}
+		public FileNameListTable Columns
+		{
+			get
+			{
+				return this.columns;
+			}
+		}
+		/// <summary>
+		/// An empty string and DBNull are treated alike. The setter stores "" as DBNull, and the
+		/// getter returns "" for DBNull or when there is no row. Url, Description and Label follow
+		/// the same rule.
+		/// </summary>
+		public string Name
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Messages.coh();
+				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return "";
+				}
+				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.coh();
+				if (value == "")
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		public string Url
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Messages.cwy();
+				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return "";
+				}
+				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cwy();
+				if (value == "")
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		public string Description
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Messages.cwx();
+				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return "";
+				}
+				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cwx();
+				if (value == "")
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		/// <summary>
+		/// Unlike the other getters, this one does not call __n454c6f140f66666ed64a6c90 first and
+		/// reads the row directly. It returns cwu when cwt is unset or true. Otherwise it returns
+		/// the quoted Label between cwv and cww, or "" when Label is empty.
+		/// </summary>
+		public string DisplayText
+		{
+			get
+			{
+				this.QcuuO = Messages.cwt();
+				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return Messages.cwu();
+				}
+				string text = this.Label;
+				if (text != "")
+				{
+					return Messages.cwv() + StringFormat.Quotes(text) + Messages.cww();
+				}
+				return "";
+			}
+		}
+		/// <summary>
+		/// Defaults to true when there is no row or the value is DBNull. IsRequired and IsDefault
+		/// default to false. These setters store the bool as given, so false is kept rather than
+		/// cleared.
+		/// </summary>
+		public bool IsEnabled
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return true;
+				}
+				this.QcuuO = Messages.cwt();
+				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]);
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cwt();
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		public bool IsRequired
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return false;
+				}
+				this.QcuuO = Messages.cws();
+				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]);
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cws();
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		public string Label
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Messages.cwr();
+				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return "";
+				}
+				return this.__nbfcebf0c7665626a77e0be88[this.QcuuO].ToString();
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cwr();
+				if (value == "")
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		public bool IsDefault
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return false;
+				}
+				this.QcuuO = Messages.cwq();
+				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && Convert.ToBoolean(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]);
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cwq();
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		/// <summary>
+		/// Tenant is the default. It is stored as DBNull and returned when the value is unset or
+		/// there is no row, so only other providers are written.
+		/// </summary>
+		public StsProvider Provider
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return StsProvider.Tenant;
+				}
+				this.QcuuO = Messages.cwp();
+				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return StsProvider.Tenant;
+				}
+				return (StsProvider)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.cwp();
+				if (value == StsProvider.Tenant)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+		/// <summary>
+		/// Office365Authentication is handled like Tenant above: stored as DBNull and returned when
+		/// unset, so only other modes are written.
+		/// </summary>
+		public SPAuthenticationMode AuthMode
+		{
+			get
+			{
+				if (!this.__n454c6f140f66666ed64a6c90())
+				{
+					return SPAuthenticationMode.Office365Authentication;
+				}
+				this.QcuuO = Messages.Ю();
+				if (DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return SPAuthenticationMode.Office365Authentication;
+				}
+				return (SPAuthenticationMode)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				this.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Messages.Ю();
+				if (value == SPAuthenticationMode.Office365Authentication)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+	}
+}

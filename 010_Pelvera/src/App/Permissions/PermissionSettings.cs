@@ -1,0 +1,484 @@
+using System;
+using System.CodeDom.Compiler;
+using System.Data;
+using Pelvera.DocKIT;
+
+namespace App.Permissions
+{
+	[GeneratedCode("System.Data.Design.TypedDataSetGenerator", "12.0.0.0")]
+	public class PermissionSettings : ExportContracts.SettingsRecord
+	{
+		internal PermissionSettings()
+		{
+			this.__nfe022c77cf1889b12ae4fc92 = new DataTable(Resources.Messages.dej());
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dei(), typeof(NTFSMappingOptions), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deh(), typeof(LevelofAssignment), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deg(), typeof(AssignmentOption), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.def(), typeof(BreakInheritanceOptions), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dee(), typeof(BreakInheritanceandAssignOptions), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ded(), typeof(ConsolidateandAssignOptions), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.cgt(), typeof(SharePermissionsOptions), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deb(), typeof(SharePermissionAssignmentLevels), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dea(), typeof(GrantPermissionsOption), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dec(), typeof(PermissionsExistingOptions), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddt(), typeof(string), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddw(), typeof(string), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddx(), typeof(string), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddv(), typeof(string), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddu(), typeof(string), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dek(), typeof(bool), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.ddz(), typeof(bool), "", MappingType.Attribute));
+		}
+
+		internal DataTable Table
+		{
+			get
+			{
+				return this.__nfe022c77cf1889b12ae4fc92;
+			}
+		}
+
+		public NTFSMappingOptions NtfsMapping
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return NTFSMappingOptions.DoNotAssignNTFSPermissions;
+				}
+				this.QcuuO = Resources.Messages.dei();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (NTFSMappingOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return NTFSMappingOptions.DoNotAssignNTFSPermissions;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.dei();
+				if (value == default(NTFSMappingOptions))
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public LevelofAssignment AssignmentLevel
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return LevelofAssignment.Item;
+				}
+				this.QcuuO = Resources.Messages.deh();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (LevelofAssignment)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return LevelofAssignment.Item;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.deh();
+				if (value == LevelofAssignment.Item)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public AssignmentOption AssignmentMode
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return AssignmentOption.RespectiveLevels;
+				}
+				this.QcuuO = Resources.Messages.deg();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (AssignmentOption)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return AssignmentOption.RespectiveLevels;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.deg();
+				if (value == default(AssignmentOption))
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public BreakInheritanceOptions BreakInheritanceMode
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return BreakInheritanceOptions.Break;
+				}
+				this.QcuuO = Resources.Messages.def();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (BreakInheritanceOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return BreakInheritanceOptions.Break;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.def();
+				if (value == BreakInheritanceOptions.Break)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public BreakInheritanceandAssignOptions BreakAndAssignMode
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return BreakInheritanceandAssignOptions.List;
+				}
+				this.QcuuO = Resources.Messages.dee();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (BreakInheritanceandAssignOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return BreakInheritanceandAssignOptions.List;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.dee();
+				if (value == default(BreakInheritanceandAssignOptions))
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public ConsolidateandAssignOptions ConsolidateAndAssignMode
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return ConsolidateandAssignOptions.List;
+				}
+				this.QcuuO = Resources.Messages.ded();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (ConsolidateandAssignOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return ConsolidateandAssignOptions.List;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.ded();
+				if (value == default(ConsolidateandAssignOptions))
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public SharePermissionsOptions SharePermissionMode
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return SharePermissionsOptions.AssignNTFS;
+				}
+				this.QcuuO = Resources.Messages.cgt();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (SharePermissionsOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return SharePermissionsOptions.AssignNTFS;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.cgt();
+				if (value == default(SharePermissionsOptions))
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public PermissionsExistingOptions ExistingPermissionsAction
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return PermissionsExistingOptions.Skip;
+				}
+				this.QcuuO = Resources.Messages.dec();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (PermissionsExistingOptions)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return PermissionsExistingOptions.Skip;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.dec();
+				if (value == default(PermissionsExistingOptions))
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public SharePermissionAssignmentLevels SharePermissionLevel
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return SharePermissionAssignmentLevels.List;
+				}
+				this.QcuuO = Resources.Messages.deb();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (SharePermissionAssignmentLevels)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return SharePermissionAssignmentLevels.List;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.deb();
+				if (value == SharePermissionAssignmentLevels.List)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public GrantPermissionsOption GrantMode
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return GrantPermissionsOption.Always;
+				}
+				this.QcuuO = Resources.Messages.dea();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (GrantPermissionsOption)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return GrantPermissionsOption.Always;
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.dea();
+				if (value == default(GrantPermissionsOption))
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public bool ApplyRecursively
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return true;
+				}
+				this.QcuuO = Resources.Messages.ddz();
+				return DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) || (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.ddz();
+				if (value)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = false;
+			}
+		}
+
+		public bool ClearExisting
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return false;
+				}
+				this.QcuuO = Resources.Messages.ddy();
+				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.ddy();
+				if (!value)
+				{
+					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
+					return;
+				}
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = true;
+			}
+		}
+
+		public string UserName
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Resources.Messages.ddx();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return "";
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.ddx();
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public string GroupName
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Resources.Messages.ddw();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return "";
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.ddw();
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public string DisplayName
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Resources.Messages.ddv();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return "";
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.ddv();
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public string ShareName
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Resources.Messages.ddu();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return "";
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.ddu();
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+
+		public string FolderPath
+		{
+			get
+			{
+				if (!base.__n454c6f140f66666ed64a6c90())
+				{
+					return "";
+				}
+				this.QcuuO = Resources.Messages.ddt();
+				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
+				{
+					return (string)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+				}
+				return "";
+			}
+			set
+			{
+				base.__n444fcef151d2d7ece3fc9587();
+				this.QcuuO = Resources.Messages.ddt();
+				this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = value;
+			}
+		}
+	}
+}

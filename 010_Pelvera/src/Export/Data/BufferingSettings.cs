@@ -1,0 +1,390 @@
+namespace Export.Data {
+    using System;
+    using System.Data;
+    
+    
+    public partial class BufferingSettings : global::Contracts.EditableRowBase {
+        
+        /// <summary>
+        /// Builds the table with thirteen typed columns. Each getter casts a cell straight to its
+        /// column type, such as int for Version and long for Revision, so a column's type and its
+        /// getter's cast must change together. MappingType.Attribute makes ADO.NET write each
+        /// column as an XML attribute rather than a child element.
+        /// </summary>
+        internal BufferingSettings() {
+            this.__nfe022c77cf1889b12ae4fc92 = new global::System.Data.DataTable(FieldNames.bbg());
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbe(), typeof(global::Export.Data.BufferingSettings.ExistingFileSettingsOptions), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbd(), typeof(global::Export.Data.BufferingSettings.CheckedOutUserOptions), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbc(), typeof(global::Export.Data.BufferingSettings.DocumentStatusOptions), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbb(), typeof(string), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bba(), typeof(int), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.baz(), typeof(bool), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bay(), typeof(bool), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bax(), typeof(string), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bav(), typeof(string), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bau(), typeof(long), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbf(), typeof(global::Export.Data.BufferingSettings.CheckinCommentsOptions), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bat(), typeof(string), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bas(), typeof(string), "", System.Data.MappingType.Attribute));
+        }
+
+        /// <summary>
+        /// Returns the same instance every time, so changes made through it are seen by this
+        /// object.
+        /// </summary>
+        internal global::System.Data.DataTable Table {
+            get {
+                return __nfe022c77cf1889b12ae4fc92;
+            }
+        }
+        
+        /// <summary>
+        /// The enum member with value 0 is stored as an empty cell. An empty cell reads back as
+        /// None.
+        /// </summary>
+        public global::Export.Data.BufferingSettings.CheckinCommentsOptions CheckinComments {
+            get {
+                // When __n454c6f140f66666ed64a6c90() returns false, every getter returns its
+                // default without touching the row.
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return global::Export.Data.BufferingSettings.CheckinCommentsOptions.None;
+                }
+                QcuuO = FieldNames.bbf();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return global::Export.Data.BufferingSettings.CheckinCommentsOptions.None;
+                }
+                return ((global::Export.Data.BufferingSettings.CheckinCommentsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+            }
+            set {
+                // Every setter calls this before writing to the row.
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bbf();
+                if ((((int)(value)) == 0)) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        /// <summary>
+        /// The enum member with value 0 is stored as an empty cell. An empty cell reads back as
+        /// DontOverwrite.
+        /// </summary>
+        public global::Export.Data.BufferingSettings.ExistingFileSettingsOptions ExistingFileSettings {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return global::Export.Data.BufferingSettings.ExistingFileSettingsOptions.DontOverwrite;
+                }
+                QcuuO = FieldNames.bbe();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return global::Export.Data.BufferingSettings.ExistingFileSettingsOptions.DontOverwrite;
+                }
+                return ((global::Export.Data.BufferingSettings.ExistingFileSettingsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bbe();
+                if ((((int)(value)) == 0)) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        /// <summary>
+        /// The enum member with value 0 is stored as an empty cell. An empty cell reads back as
+        /// LeaveAsIs.
+        /// </summary>
+        public global::Export.Data.BufferingSettings.CheckedOutUserOptions CheckedOutUser {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return global::Export.Data.BufferingSettings.CheckedOutUserOptions.LeaveAsIs;
+                }
+                QcuuO = FieldNames.bbd();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return global::Export.Data.BufferingSettings.CheckedOutUserOptions.LeaveAsIs;
+                }
+                return ((global::Export.Data.BufferingSettings.CheckedOutUserOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bbd();
+                if ((((int)(value)) == 0)) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        /// <summary>
+        /// An empty cell reads as CheckIn, and the setter stores CheckIn as an empty cell, so
+        /// CheckIn survives a round trip. When __n454c6f140f66666ed64a6c90() returns false, this
+        /// getter returns CheckOut instead.
+        /// </summary>
+        public global::Export.Data.BufferingSettings.DocumentStatusOptions DocumentStatus {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return global::Export.Data.BufferingSettings.DocumentStatusOptions.CheckOut;
+                }
+                QcuuO = FieldNames.bbc();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return global::Export.Data.BufferingSettings.DocumentStatusOptions.CheckIn;
+                }
+                return ((global::Export.Data.BufferingSettings.DocumentStatusOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bbc();
+                // The test is against the CheckIn member, not against zero as in the other enum
+                // setters.
+                if ((value == global::Export.Data.BufferingSettings.DocumentStatusOptions.CheckIn)) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        /// <summary>
+        /// An empty string is stored as an empty cell, and an empty cell reads back as "". Author,
+        /// Keywords and Category follow the same rule.
+        /// </summary>
+        public string Label {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return "";
+                }
+                QcuuO = FieldNames.bbb();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return "";
+                }
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bbb();
+                if ((((string)(value)) == "")) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        /// <summary>
+        /// Setting 0 or a negative value clears the cell, which reads back as 0. For example,
+        /// setting -3 reads back 0.
+        /// </summary>
+        public int Version {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return 0;
+                }
+                QcuuO = FieldNames.bba();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return 0;
+                }
+                int i = 0;
+                i = ((int)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return i;
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bba();
+                if ((value <= 0)) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        /// <summary>
+        /// Only true is stored. Setting false clears the cell, which reads back as false.
+        /// </summary>
+        public bool IsPublished {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return false;
+                }
+                QcuuO = FieldNames.baz();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return false;
+                }
+                return ((bool)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.baz();
+                if ((value == false)) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = ((bool)(true));
+                }
+            }
+        }
+        
+        /// <summary>
+        /// The setter stores false and true alike, unlike IsPublished, so a cleared cell only
+        /// arises from the table itself. The getter swallows any exception and reports false.
+        /// </summary>
+        public bool IsHidden {
+            get {
+                try  {
+                    if (!(__n454c6f140f66666ed64a6c90())) {
+                        return false;
+                    }
+                    QcuuO = FieldNames.bay();
+                    if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                        return false;
+                    }
+                    return ((bool)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                }
+                catch  {
+                    return false;
+                }
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bay();
+                __nbfcebf0c7665626a77e0be88[QcuuO] = ((bool)(value));
+            }
+        }
+        
+        public string Author {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return "";
+                }
+                QcuuO = FieldNames.bax();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return "";
+                }
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bax();
+                if ((((string)(value)) == "")) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = ((string)(value));
+                }
+            }
+        }
+        
+        /// <summary>
+        /// An empty cell, or a false __n454c6f140f66666ed64a6c90(), yields FieldNames.baw(). The
+        /// setter does not turn "" into an empty cell, so a stored "" reads back as "", not as that
+        /// default.
+        /// </summary>
+        public string FolderPath {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return FieldNames.baw();
+                }
+                QcuuO = FieldNames.bav();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return FieldNames.baw();
+                }
+                return ((string)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bav();
+                __nbfcebf0c7665626a77e0be88[QcuuO] = ((string)(value));
+            }
+        }
+        
+        /// <summary>
+        /// Defaults to 1, not 0. Setting 0 or any negative value clears the cell, which then reads
+        /// back as 1. For example, setting 5 reads back 5, while setting 0 or -2 reads back 1.
+        /// </summary>
+        public long Revision {
+            get {
+                long i = ((long)(1));
+                try  {
+                    if (!(__n454c6f140f66666ed64a6c90())) {
+                        return ((long)(1));
+                    }
+                    QcuuO = FieldNames.bau();
+                    if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                        return ((long)(1));
+                    }
+                    i = ((long)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                }
+                catch  {
+                    i = ((long)(1));
+                }
+                return i;
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bau();
+                if ((value <= 0)) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        public string Keywords {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return "";
+                }
+                QcuuO = FieldNames.bat();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return "";
+                }
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bat();
+                if ((((string)(value)) == "")) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+        
+        public string Category {
+            get {
+                if (!(__n454c6f140f66666ed64a6c90())) {
+                    return "";
+                }
+                QcuuO = FieldNames.bas();
+                if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
+                    return "";
+                }
+                return __nbfcebf0c7665626a77e0be88[QcuuO].ToString();
+            }
+            set {
+                __n444fcef151d2d7ece3fc9587();
+                QcuuO = FieldNames.bas();
+                if ((((string)(value)) == "")) {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
+                }
+                else {
+                    __nbfcebf0c7665626a77e0be88[QcuuO] = value;
+                }
+            }
+        }
+    }
+}

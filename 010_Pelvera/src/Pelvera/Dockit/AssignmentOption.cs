@@ -1,0 +1,8 @@
+namespace Pelvera.Dockit
+{
+	public enum AssignmentOption
+	{
+		RespectiveLevels,
+		Consolidate
+	}
+}

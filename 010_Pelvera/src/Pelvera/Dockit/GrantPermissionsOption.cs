@@ -1,0 +1,8 @@
+namespace Pelvera.Dockit
+{
+	public enum GrantPermissionsOption
+	{
+		Always,
+		OnlyIfavailable
+	}
+}

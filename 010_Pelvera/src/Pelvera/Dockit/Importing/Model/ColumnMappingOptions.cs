@@ -1,0 +1,8 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum ColumnMappingOptions
+	{
+		UseDefault,
+		UseMappingTemplate
+	}
+}

@@ -1,0 +1,7 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public interface IFilesystemImporttoLibrary
+	{
+		TaskSettings Tasksettings { get; set; }
+	}
+}

@@ -1,0 +1,10 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum MetadataOptions
+	{
+		DoNotImport,
+		ImportAll,
+		ImportSelected,
+		IgnoreSelected
+	}
+}

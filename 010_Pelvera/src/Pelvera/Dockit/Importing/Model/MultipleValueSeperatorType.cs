@@ -1,0 +1,11 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum MultipleValueSeperatorType
+	{
+		Semicolon,
+		Colon,
+		Comma,
+		Pipe,
+		Slash
+	}
+}

@@ -1,0 +1,14 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum OldContentApprovalStatusOptions
+	{
+		Approved,
+		Denied,
+		Pending,
+		Draft,
+		Scheduled,
+		None,
+		MetadataFileColumn,
+		FromCustomProperty
+	}
+}

@@ -1,0 +1,10 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum OldContentTypeOptions
+	{
+		UseDefault,
+		Specified,
+		FromMetadata,
+		FromCustomProperty
+	}
+}

@@ -1,0 +1,8 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum OldFailSafeActionType
+	{
+		DoNotImportFile,
+		UseDefault
+	}
+}

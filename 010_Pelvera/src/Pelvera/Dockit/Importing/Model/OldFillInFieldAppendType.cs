@@ -1,0 +1,9 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum OldFillInFieldAppendType
+	{
+		DoNotAddNewValues,
+		AlwaysAddNewValues,
+		UseSharePointDefault
+	}
+}

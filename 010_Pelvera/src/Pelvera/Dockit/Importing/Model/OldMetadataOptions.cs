@@ -1,0 +1,10 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum OldMetadataOptions
+	{
+		DoNotImport,
+		ImportAll,
+		ImportSelected,
+		IgnoreSelected
+	}
+}

@@ -1,0 +1,12 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum OldSystemUserUpdateOptions
+	{
+		None,
+		Specific,
+		MetadataFileColumn,
+		CustomProperty,
+		UseAsDestination,
+		SummaryProperty
+	}
+}

@@ -1,0 +1,12 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+	public enum PathSeperatorType
+	{
+		Semicolon,
+		Colon,
+		Comma,
+		Pipe,
+		Slash,
+		Arrow
+	}
+}

@@ -1,0 +1,9 @@
+namespace Pelvera.Dockit.Importing.ProcessManagement
+{
+	public enum UIUpdateState
+	{
+		Calculation,
+		Migration,
+		Updating
+	}
+}

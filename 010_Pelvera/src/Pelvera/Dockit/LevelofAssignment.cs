@@ -1,0 +1,12 @@
+namespace Pelvera.Dockit
+{
+	public enum LevelofAssignment
+	{
+		None,
+		SiteCollection,
+		Site,
+		List,
+		Folder,
+		Item
+	}
+}

@@ -1,0 +1,9 @@
+namespace Pelvera.Dockit
+{
+	public enum NTFSMappingOptions
+	{
+		DoNotAssignNTFSPermissions,
+		AssignFromMetadataFile,
+		AssignFromMapping
+	}
+}

@@ -1,0 +1,9 @@
+namespace Pelvera.Dockit
+{
+	public enum PermissionsExistingOptions
+	{
+		Skip,
+		Merge,
+		Replace
+	}
+}

@@ -1,0 +1,29 @@
+using System;
+using System.Xml;
+using System.Xml.XPath;
+using Diagnostics2;
+
+namespace App.Helpers
+{
+    public static class XmlElementExtensions
+    {
+        /// <summary>
+        /// A missing attribute gives an empty string and a warning instead of an exception, so a
+        /// missing attribute looks the same as one with an empty value.
+        /// </summary>
+        public static string GetAttributeOrWarn(this System.Xml.XmlElement element, string attributeName)
+        {
+            if (element.HasAttribute(attributeName))
+                return element.Attributes[attributeName].Value;
+
+            LogHost.__n280f089b980c4d8c15c495e0(()
+                => LogHost.__n11f437edcd80159c3002a383().WriteWarning(
+                    Guid.Empty,
+                    ResourceStrings.eze(),
+                    ResourceStrings.ezf(),
+                    new string[] { attributeName, ResourceStrings.ezg(), element.OuterXml }));
+
+            return string.Empty;
+        }
+    }
+}

@@ -1,0 +1,18 @@
+using System;
+using System.Runtime.CompilerServices;
+using System.Threading.Tasks;
+
+namespace fpig9Z
+{
+	/// <summary>
+	/// Wraps a lazily created task so it can be awaited directly; the task is created on first
+	/// await and reused for later awaits.
+	/// </summary>
+	public sealed class LazyTask<T> : Lazy<Task<T>>
+	{
+		public TaskAwaiter<T> GetAwaiter()
+		{
+			return Value.GetAwaiter();
+		}
+	}
+}

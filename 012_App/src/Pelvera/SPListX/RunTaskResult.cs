@@ -1,0 +1,26 @@
+namespace Pelvera.SPListX
+{
+    /// <summary>
+	/// Task run result.
+	/// </summary>
+    public enum RunTaskResult
+	{
+        /// <summary>
+		/// The task is completed.
+		/// </summary>
+		Completed,
+		/// <summary>
+		/// The task is incomplete.
+		/// </summary>
+		Incomplete,
+		/// <summary>
+		/// The task is evaluation Limit reached.
+		/// </summary>
+		ByEvalLimit,
+		/// <summary>
+		/// The task is cancelled.
+		/// </summary>
+		ByCancellation
+	}
+
+}

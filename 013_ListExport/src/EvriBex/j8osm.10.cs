@@ -1,0 +1,822 @@
+using System;
+using System.Data;
+using System.Xml;
+using System.IO;
+using System.Text;
+
+using System.Linq;
+
+using System.Collections.Generic;
+using Microsoft.SharePoint.Client;
+using Pelvera.SPListX.Exporting.Model;
+using __na963f81adc3205f5338c655e;
+using Pelvera.SPListX.Exporting.Model.MetadataOptions;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+
+namespace EvriBex
+{
+    public partial class j8osm : u, C0mct, CMmdrZ
+    {
+        #region Model Events
+
+        /// <summary>
+        /// Event that needs to be logged while list export
+        /// </summary>
+        private void LogListExportEvent()
+        {
+            // Each failure inside this method is written to the application log and swallowed, so
+            // a logging problem never stops the list export.
+            try
+            {
+                // Only an empty string triggers the fallback; a null result is passed through to
+                // the log line unchanged.
+                string IpAddress = OvKoI.__n7ad174279e48c03a8958ff8e();
+                if (IpAddress == string.Empty)
+                    IpAddress = bg.Τ();
+
+                // ld is normalised so it is never null after this point, and later writes can call
+                // Replace on it.
+                if (!string.IsNullOrEmpty(ld))
+                {
+                    ld = ld.Replace(bg.aki(), "");
+                }
+                else
+                {
+                    ld = string.Empty;
+                }
+
+                if (jy != null)
+                {
+                    // Every value goes through sfiqp before being written, so the columns follow
+                    // the format string of bg.akk() in this exact order.
+                    jy.WriteLine(
+                        bg.akk(), IpAddress,
+                        jDxyR.__nf9f807550aebec68990221df.sfiqp(la), jDxyR.__nf9f807550aebec68990221df.sfiqp(kq), jDxyR.__nf9f807550aebec68990221df.sfiqp(E1WXf), jDxyR.__nf9f807550aebec68990221df.sfiqp(kt), jDxyR.__nf9f807550aebec68990221df.sfiqp(lf), jDxyR.__nf9f807550aebec68990221df.sfiqp(ku), jDxyR.__nf9f807550aebec68990221df.sfiqp(ld),
+                        jDxyR.__nf9f807550aebec68990221df.sfiqp(lc), jDxyR.__nf9f807550aebec68990221df.sfiqp(bWxRE), jDxyR.__nf9f807550aebec68990221df.sfiqp(xmw2z), jDxyR.__nf9f807550aebec68990221df.sfiqp(lj), jDxyR.__nf9f807550aebec68990221df.sfiqp(kx), jDxyR.__nf9f807550aebec68990221df.sfiqp(OOkLy));
+
+                    jy.Flush();
+                    // A negative bWxRE or a non-empty xmw2z marks the list as failed. That bumps
+                    // both counters, records the web request, refreshes the options row and calls
+                    // sLX8l before the track row is saved.
+                    if (bWxRE < 0 || xmw2z != string.Empty)
+                    {
+                        HFGYp++;
+                        MUwWw++;
+                        LogWebRequest();
+                        TrackExportOptions();
+                        sLX8l();
+                    }
+                    // The track row is saved with an Incomplete result and a temporary xmw2z
+                    // value. xmw2z is then cleared and z9OHQ replaced, so the next list starts
+                    // with an empty error and buffer.
+                    mh = ExportResult.Incomplete;
+                    xmw2z = bg.akc();
+                    SaveTrackFile();
+                    xmw2z = string.Empty;
+                    z9OHQ = new StringBuilder();
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.akl(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Method to track the web request executed.
+        /// </summary>
+        private void LogWebRequest()
+        {
+            // This mirrors LogListExportEvent but writes to jz and has no trailing OOkLy value.
+            try
+            {
+
+                string IpAddress = OvKoI.__n7ad174279e48c03a8958ff8e();
+                if (IpAddress == string.Empty)
+                    IpAddress = bg.Τ();
+
+                if (jz != null)
+                {
+                    jz.WriteLine(bg.akh(),
+                    IpAddress, jDxyR.__nf9f807550aebec68990221df.sfiqp(la), jDxyR.__nf9f807550aebec68990221df.sfiqp(kq),
+                    jDxyR.__nf9f807550aebec68990221df.sfiqp(E1WXf), jDxyR.__nf9f807550aebec68990221df.sfiqp(kt), jDxyR.__nf9f807550aebec68990221df.sfiqp(lf),
+                    jDxyR.__nf9f807550aebec68990221df.sfiqp(ku), jDxyR.__nf9f807550aebec68990221df.sfiqp(ld.Replace(bg.aki(), "")),
+                    jDxyR.__nf9f807550aebec68990221df.sfiqp(lc), jDxyR.__nf9f807550aebec68990221df.sfiqp(bWxRE), jDxyR.__nf9f807550aebec68990221df.sfiqp(xmw2z),
+                    jDxyR.__nf9f807550aebec68990221df.sfiqp(lj), jDxyR.__nf9f807550aebec68990221df.sfiqp(kx));
+                    jz.Flush();
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.akj(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Writes the exported row and its file to the log
+        /// </summary>
+        private void LogExportedRow(DataRow row, string file)
+        {
+            // Nothing is written unless both the writer ka and the row exist.
+            try
+            {
+
+                string IpAddress = OvKoI.__n7ad174279e48c03a8958ff8e(); ;
+                if (IpAddress == string.Empty)
+                    IpAddress = bg.Τ();
+
+                if (ka != null && row != null)
+                {
+                    // The column-name header is written only for the first row that is logged;
+                    // clearing kd keeps later rows from repeating it.
+                    if (kd)
+                    {
+                        foreach (DataColumn col in row.Table.Columns)
+                        {
+                            // Each name and value is followed by the IpAddress string, and the
+                            // line ends with a final field (bg.aip() for the header, the file for
+                            // data rows).
+                            ka.Write(jDxyR.__nf9f807550aebec68990221df.sfiqp(col.ColumnName) + IpAddress);
+                        }
+                        ka.WriteLine(jDxyR.__nf9f807550aebec68990221df.sfiqp(bg.aip()));
+                        kd = false;
+                    }
+
+                    foreach (DataColumn col in row.Table.Columns)
+                    {
+                        // Values are taken in the table's column order, so they line up with the
+                        // header written from the same table.
+                        ka.Write(jDxyR.__nf9f807550aebec68990221df.sfiqp(row[col]) + IpAddress);
+                    }
+                    ka.WriteLine(jDxyR.__nf9f807550aebec68990221df.sfiqp(file));
+                    ka.Flush();
+                }
+            }
+            catch (Exception exx)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.akg(), exx.Message);
+            }
+        }
+
+        /// <summary>
+        /// Writes an entry to the summary log.
+        /// </summary>
+        private void LogSummaryEntry()
+        {
+            try
+            {
+                // The summary line carries fewer fields than the list event line, with QHQfc and
+                // lk in place of the error fields.
+                string IpAddress = OvKoI.__n7ad174279e48c03a8958ff8e(); ;
+                if (IpAddress == string.Empty)
+                    IpAddress = bg.Τ();
+
+                if (YPqf0Z != null)
+                {
+                    YPqf0Z.WriteLine(bg.ake(),
+                        IpAddress, jDxyR.__nf9f807550aebec68990221df.sfiqp(la), jDxyR.__nf9f807550aebec68990221df.sfiqp(QHQfc),
+                        jDxyR.__nf9f807550aebec68990221df.sfiqp(E1WXf), jDxyR.__nf9f807550aebec68990221df.sfiqp(kt),
+                        jDxyR.__nf9f807550aebec68990221df.sfiqp(ku), jDxyR.__nf9f807550aebec68990221df.sfiqp(lk));
+                    YPqf0Z.Flush();
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.akf(), ex.Message);
+            }
+        }
+
+        #endregion
+
+        #region Track Web Requests
+
+        /// <summary>
+        /// This routine initiates the web request tracking records
+        /// </summary>
+        private void InitializeWebRequestTracking()
+        {
+            // ir starts as the Windows domain and user joined by a separator. If the lookup below
+            // throws, this default is what gets passed on.
+            ir = Environment.UserDomainName + bg.acq() + Environment.UserName;
+            try
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), bg.ajy(), ir);
+
+                // For the online provider a fixed value replaces the user identity; otherwise om
+                // resolves it from gg.
+                if (hw.SourceSite.Provider == StsProvider.MicrosoftOnlineProvider)
+                    ir = bg.ajz();
+                else
+                    ir = om(gg);
+
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), bg.aka(), ir);
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.akb(), ex.Message);
+            }
+            finally
+            {
+                // This runs whether or not the lookup succeeded, so C2TRfZ always receives some
+                // value of ir.
+                try
+                {
+                    C2TRfZ.__n2cdc942ab7dead876c714357(ir, bg.akc());
+                }
+                catch (Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.akb(), bg.akd(), ex.Message);
+                }
+            }
+        }
+
+        #endregion Track Web Requests
+        /// <summary>
+        /// Initialize the member variables
+        /// </summary>
+        private void InitializeMembers()
+        {
+            // This resets every per-list counter and text field so values from a previous list
+            // never leak into the next track row.
+            SYKVk = 0;
+            lp = 0;
+            lw = 0;
+            VQ4KzZ = 0;
+            lu = 0;
+            lv = 0;
+            lx = 0;
+            ly = 0;
+            NNjy9 = 0;
+            lz = 0;
+            ma = 0;
+            mc = 0;
+            W6a8KZ = 0;
+            HFGYp = 0;
+            lf = "";
+            OOkLy = 1;
+            mh = ExportResult.Incomplete;
+            xmw2z = "";
+            lj = "";
+            kw = "";
+            kx = "";
+            lf = "";
+            OOkLy = 1;
+            lYCbiZ = "";
+            li = new List<ListViewInformation>();
+            M4gJ8 = new List<string>();
+            // la is the start time written at the front of each log line for this list.
+            la = DateTime.Now;
+            lc = "";
+            ld = "";
+            kz = string.Empty;
+        }
+        private void UpdateProgress()
+        {
+            string path = "";
+
+            try
+            {
+                // The percentage is recomputed only while mk is set; otherwise the last value of
+                // Wu0LBZ is reused.
+                if (mk == true)
+                {
+                    // NEChGZ * mi gives the completed-block base and j1TU1Z / mj adds the current
+                    // fraction. For example, 2 * 50 + 10 / 40 = 100.25, and the cast below
+                    // truncates it to 100.
+                    Wu0LBZ = NEChGZ * mi + (double)j1TU1Z / (double)mj;
+                }
+
+                // The path shown in progress is chosen by priority: the physical export path, then
+                // the open file's name, then the metadata export path.
+                if (hw.FileOptions.ExportPhysicalFile)
+                    path = ku;
+                else if (A8vZiZ != null && A8vZiZ.FileName != null)
+                    path = A8vZiZ.FileName;
+                else
+                    path = hw.Metadata.MetadataFileExportPath;
+
+                // When ZLQ3L matches bg.aex(), the overload that also takes the totals mj and mi
+                // is used.
+                if (ZLQ3L == bg.aex())
+                    C2TRfZ.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
+                else
+                    C2TRfZ.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajw(), ex.Message);
+            }
+        }
+        #region Model Properties
+        public DataSet bqq
+        {
+            get { return KBiSCZ; }
+        }
+
+        #endregion Model Properties
+
+        #region Logfile Methods
+
+        /// <summary>
+        /// This method creates the dataset that stores the xml value
+        /// </summary>
+        private void CreateLogDataSet()
+        {
+            // This builds one parent table, Q1G7D, keyed by the list identifier, with four child
+            // tables linked to it through nested relations.
+            KBiSCZ = new DataSet(bg.ajb());
+            Q1G7D = new DataTable(bg.ψ());
+            Q1G7D.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
+            Q1G7D.Columns.Add(new DataColumn(bg.ajc(), typeof(bool), "", MappingType.Attribute));
+            Q1G7D.Columns.Add(new DataColumn(bg.ajd(), typeof(bool), "", MappingType.Attribute));
+            Q1G7D.Columns.Add(new DataColumn(bg.aje(), typeof(bool), "", MappingType.Attribute));
+            Q1G7D.Columns.Add(new DataColumn(bg.ajf(), typeof(bool), "", MappingType.Attribute));
+            Q1G7D.Columns.Add(new DataColumn(bg.ajg(), typeof(string), "", MappingType.Attribute));
+            Q1G7D.Columns.Add(new DataColumn(bg.ajh(), typeof(string), "", MappingType.Attribute));
+            Q1G7D.Columns.Add(new DataColumn(bg.aji(), typeof(int), "", MappingType.Attribute));
+            Q1G7D.Columns.Add(new DataColumn(bg.ajj(), typeof(bool), "", MappingType.Attribute));
+            kj = new DataTable(bg.ajk());
+            // The link column is Hidden, so it is not written as an attribute; the nesting in the
+            // XML carries the link instead.
+            kj.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Hidden));
+            kj.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
+            kj.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
+
+            uGStPZ = new DataTable(bg.ajn());
+            uGStPZ.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Hidden));
+            uGStPZ.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
+            uGStPZ.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
+            uGStPZ.Columns.Add(new DataColumn(bg.ajo(), typeof(bool), "", MappingType.Attribute));
+            uGStPZ.Columns.Add(new DataColumn(bg.ajp(), typeof(bool), "", MappingType.Attribute));
+
+            lOsF0Z = new DataTable(bg.г());
+            lOsF0Z.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Hidden));
+            lOsF0Z.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
+            lOsF0Z.Columns.Add(new DataColumn(bg.ajq(), typeof(bool), "", MappingType.Attribute));
+
+            kk = new DataTable(bg.ajr());
+            // Unlike the other child tables, kk writes its link column as a visible attribute.
+            kk.Columns.Add(new DataColumn(bg.ajl(), typeof(string), "", MappingType.Attribute));
+            kk.Columns.Add(new DataColumn(bg.aan(), typeof(string), "", MappingType.Attribute));
+            kk.Columns.Add(new DataColumn(bg.ajm(), typeof(string), "", MappingType.Attribute));
+            kk.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
+            KBiSCZ.Tables.Add(Q1G7D);
+            KBiSCZ.Tables.Add(uGStPZ);
+            KBiSCZ.Tables.Add(lOsF0Z);
+            KBiSCZ.Tables.Add(kj);
+            KBiSCZ.Tables.Add(kk);
+            // The primary key is what lets AddListColumnInformation find an existing list row with
+            // Rows.Find.
+            Q1G7D.PrimaryKey = new DataColumn[] { Q1G7D.Columns[bg.aan()] };
+            // Passing true creates a foreign-key constraint, so a child row whose link value has
+            // no parent row in Q1G7D is rejected. Nested makes the child rows appear inside their
+            // parent element in the XML.
+            DataRelation relation = new DataRelation(bg.ajs(), Q1G7D.Columns[bg.aan()], uGStPZ.Columns[bg.ajl()], true);
+            relation.Nested = true;
+
+            DataRelation relation1 = new DataRelation(bg.ajt(), Q1G7D.Columns[bg.aan()], lOsF0Z.Columns[bg.ajl()], true);
+            relation1.Nested = true;
+
+            DataRelation relation2 = new DataRelation(bg.aju(), Q1G7D.Columns[bg.aan()], kj.Columns[bg.ajl()], true);
+            relation2.Nested = true;
+
+            DataRelation relation3 = new DataRelation(bg.ajv(), Q1G7D.Columns[bg.aan()], kk.Columns[bg.ajl()], true);
+            relation3.Nested = true;
+
+            KBiSCZ.Relations.Add(relation);
+            KBiSCZ.Relations.Add(relation1);
+            KBiSCZ.Relations.Add(relation2);
+            KBiSCZ.Relations.Add(relation3);
+        }
+
+        /// <summary>
+        /// Adds the column information to the dataset
+        /// </summary>
+        /// <param name="listViewFormatted">The list view formatted.</param>
+        private void AddListColumnInformation(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listViewFormatted)
+        {
+            // A list is fully described only the first time it is seen. Later calls only refresh
+            // the parent row's values.
+            try
+            {
+                DataRow listRow = Q1G7D.Rows.Find(listViewFormatted.__na125081a0ea7a5c88b26f709());
+                if (listRow == null)
+                {
+
+                    // The values are positional and must match the column order of Q1G7D defined
+                    // in CreateLogDataSet.
+                    Q1G7D.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq, listViewFormatted.__n44743630dc4ac83e8f128480(), listViewFormatted.gZyGOZ());
+                    if (!hw.Metadata.ExportMetadataColumns.Equals(ExportMetadataColumnsOptions.DontExport))
+                    {
+                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 format = null;
+                        if (hw.Metadata.ExportMetadataColumns == ExportMetadataColumnsOptions.ExportSelected)
+                        {
+                            foreach (string columnName in br3p0Z.bqz.Keys)
+                            {
+                                format = br3p0Z.bqz[columnName];
+                                // A selected column with no format is still recorded, under its
+                                // own name with a fixed type text and a false flag.
+                                if (format == null)
+                                    uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), columnName, bg.aiw(), false);
+                                else
+                                    uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), format.BYp5WZ(), format.__nb0abfb095c5eae6afe17cf63(), true);
+                            }
+
+                        }
+                        else
+                        {
+                            // Every known metadata format is recorded with a true flag when all
+                            // columns are exported.
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataFormat in br3p0Z.bqy)
+                            {
+                                uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
+                            }
+                        }
+
+                    }
+
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), bg.aiy());
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 documentLibraryColumnInformation in listViewFormatted.__nec6e1c77fb34b500939e1aa0())
+                    {
+                        kj.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), documentLibraryColumnInformation.ytPx1Z(), documentLibraryColumnInformation.__nb0abfb095c5eae6afe17cf63());
+                    }
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), bg.aiz());
+
+                    if (hw.ListRuleSettings.ApplyExportCondition)
+                    {
+                        foreach (FieldNameCollection collection in hw.FieldNameCollection)
+                        {
+                            bool found = false;
+                            // The scan continues after a match, and found stays true once set.
+                            // Only condition fields with no matching column in drDtpZ go to kk.
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 data in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                            {
+                                if (string.Equals(data.ytPx1Z(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+                                {
+                                    found = true;
+                                }
+                            }
+                            if (found == false)
+                            {
+                                kk.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), collection.DisplayName, collection.FieldType, bg.aja());
+                            }
+                        }
+
+                    }
+                    // AcceptChanges marks all rows as unchanged after each list is added.
+                    Q1G7D.AcceptChanges();
+                    uGStPZ.AcceptChanges();
+                    lOsF0Z.AcceptChanges();
+                    kj.AcceptChanges();
+                    kk.AcceptChanges();
+                    listRow = null;
+                }
+                else
+                {
+                    // The array has seven values, so only the first seven columns are overwritten
+                    // and the remaining columns keep their values.
+                    listRow.ItemArray = new object[] { listViewFormatted.__na125081a0ea7a5c88b26f709(), listViewFormatted.__n9adad7cd7c18e76640cc5020(), listViewFormatted.__ne8c9393ff2519c6b3e0ef511(), listViewFormatted.rlHaW(), listViewFormatted.__n1c5b1d8e326d96069b1abf1a(), true, iq };
+                    Q1G7D.AcceptChanges();
+                    listRow = null;
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.aix(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Method to write the value of xml file
+        /// </summary>
+        private void WriteLogFile()
+        {
+            XmlTextWriter writer = null;
+            try
+            {
+                // The file is written as UTF-16 (Encoding.Unicode) in the folder gd.
+                writer = new XmlTextWriter(gd + bg.ait(), Encoding.Unicode);
+                KBiSCZ.WriteXml(writer);
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aiu(), bg.aiv(), ex.Message);
+            }
+            finally
+            {
+                // The writer is flushed and closed even after a failed write, which releases the
+                // file handle.
+                if ((writer != null))
+                {
+                    writer.Flush();
+                    writer.Close();
+                    writer = null;
+                }
+            }
+        }
+        #endregion Logfile Methods
+
+        #region Track Methods
+        /// <summary>
+        /// Initialize the dataset necessary to create a track file 
+        /// </summary>
+        private void CreateTrackDataSet()
+        {
+            // The track dataset holds two tables: kf for the export options and S7Jev for one row
+            // per tracked list.
+            ke = new DataSet(bg.ahn());
+            kf = new DataTable(bg.aho());
+            kf.Columns.Add(new DataColumn(bg.ahp(), typeof(int), "", MappingType.Attribute));
+            kf.Columns.Add(new DataColumn(bg.ahq(), typeof(string), "", MappingType.Attribute));
+            kf.Columns.Add(new DataColumn(bg.ahr(), typeof(string), "", MappingType.Attribute));
+            kf.Columns.Add(new DataColumn(bg.ahs(), typeof(string), "", MappingType.Attribute));
+            kf.Columns.Add(new DataColumn(bg.aht(), typeof(string), "", MappingType.Attribute));
+            S7Jev = new DataTable(bg.ahu());
+            S7Jev.Columns.Add(new DataColumn(bg.ahv(), typeof(string), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.ahw(), typeof(string), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.ahx(), typeof(string), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.ahy(), typeof(string), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.ahz(), typeof(string), "", MappingType.Attribute));
+            // This column holds a list object, so it is mapped as an element rather than an
+            // attribute.
+            S7Jev.Columns.Add(new DataColumn(bg.aia(), typeof(List<ListViewInformation>), "", MappingType.Element));
+            S7Jev.Columns.Add(new DataColumn(bg.aib(), typeof(double), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aic(), typeof(double), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aid(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aie(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aif(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aig(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aih(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aii(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aij(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aik(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.ail(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aim(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.ain(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aio(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aip(), typeof(string), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.aiq(), typeof(string), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.air(), typeof(int), "", MappingType.Attribute));
+            S7Jev.Columns.Add(new DataColumn(bg.ais(), typeof(string), "", MappingType.Attribute));
+
+            ke.Tables.Add(kf);
+            ke.Tables.Add(S7Jev);
+        }
+
+        /// <summary>
+        /// This routine adds or updates the row that tracks the export options
+        /// </summary>
+        private void TrackExportOptions()
+        {
+            try
+            {
+
+                // Only one options row is ever kept; the first call creates it and later calls
+                // overwrite it in place.
+                if (kg == null)
+                {
+                    kg = kf.Rows.Add(MUwWw, ip, ir, ll, mg);
+                }
+                else
+                {
+                    kg.ItemArray = new object[] { MUwWw, ip, ir, ll, mg };
+                }
+                kf.AcceptChanges();
+
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ahm(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// This routine adds or updates the track row of the current list and saves the track file
+        /// </summary>
+        private void SaveTrackFile()
+        {
+            string tempSite = string.Empty;
+            try
+            {
+                // The site key comes from drDtpZ when it exists, otherwise from KSsPu when ZLQ3L
+                // matches bg.aex(), otherwise empty.
+                if (drDtpZ != null)
+                    tempSite = drDtpZ.__na125081a0ea7a5c88b26f709();
+                else if (ZLQ3L == bg.aex())
+                    tempSite = KSsPu;
+                else
+                    tempSite = "";
+                // A new track row is added when there is none yet or when the site differs from
+                // TBRI1Z, ignoring case; repeat saves for the same site overwrite that row.
+                if (ZKG82Z == null || string.Compare(tempSite, TBRI1Z, true) != 0)
+                {
+                    // The values are positional against the S7Jev columns, so their order must
+                    // follow CreateTrackDataSet.
+                    ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, lYCbiZ, li, SYKVk,
+                        lp, VQ4KzZ, lu, lw, lv, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky);
+                    TBRI1Z = tempSite;
+                    kl = ku;
+                }
+                else
+                {
+                    ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, lYCbiZ, li, SYKVk,
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky};
+                }
+                S7Jev.AcceptChanges();
+                ke.AcceptChanges();
+                // The whole dataset is rewritten on every save, so the file always reflects the
+                // latest state of every row.
+                string trackFile = gd + bg.ahk();
+                // An existing file is truncated and a missing one is created, so stale bytes from
+                // a longer earlier file never remain.
+                using (FileStream stream = new FileStream(trackFile, System.IO.File.Exists(trackFile) ? FileMode.Truncate : FileMode.CreateNew, FileAccess.Write))
+                    ke.WriteXml(stream);
+
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ahl(), ex.Message);
+            }
+        }
+
+        #endregion Track Methods
+
+
+        #region Save Methods
+
+        public string bqr
+        {
+            set { kr = value; }
+        }
+
+        public int UzRRZ
+        {
+            set { bWxRE = value; }
+        }
+
+        public string bqs
+        {
+            set { km = value; }
+        }
+
+        public string bqt
+        {
+            set { kn = value; }
+        }
+
+        public string bqu
+        {
+            get { return NAS0d; }
+            set { NAS0d = value; }
+        }
+        #endregion
+
+
+        /// <summary>
+        /// Track Metadata Information
+        /// </summary>
+        public void TrackMetadata()
+        {
+            // The metadata text is built from km and kn and passed to ou together with the current
+            // kw.
+            kw = ou(kw, km + bg.ahj() + kn + bg.ү());
+        }
+
+        /// <summary>
+        /// Builds a unique name for the exported file
+        /// </summary>
+        /// <param name="exportType">Export File Type</param>
+        private string GetExportFileName(string exportType)
+        {
+            // An empty type uses the general counter ko and restarts the typed counter. Any other
+            // type uses kp.
+            if (string.IsNullOrEmpty(exportType))
+            {
+                ResetFileCount();
+                // The counter is incremented before formatting, so the first name gets 1.
+                return string.Format(bg.brd(), ko = ko + 1);
+            }
+            else
+                return string.Format(bg.Ҹ(), exportType, kp = kp + 1);
+
+        }
+
+        /// <summary>
+        /// This method is used to reset the current file count.
+        /// </summary>
+        private void ResetFileCount()
+        {
+            // Clearing MB3y8Z here goes with the restart of kp.
+            kp = 0;
+            MB3y8Z = string.Empty;
+        }
+        #region Export Methods
+
+        /// <summary>
+        /// These helpers compare columnType with no regard to case. A null columnType throws.
+        /// </summary>
+        private static bool HasMilestoneType(MetadataFormats milestone)
+        {
+            return milestone.columnType.Equals(bg.aal(), StringComparison.InvariantCultureIgnoreCase);
+        }
+
+        private static bool HasDateTimeType(MetadataFormats dateTime)
+        {
+            return dateTime.columnType.Equals(bg.ª(), StringComparison.InvariantCultureIgnoreCase);
+        }
+
+        private static bool HasRuleType(MetadataFormats rule)
+        {
+            return rule.columnType.Equals(bg.aak(), StringComparison.InvariantCultureIgnoreCase);
+        }
+
+        private static bool HasSingleLineOfTextType(MetadataFormats singleLineOfText)
+        {
+            return singleLineOfText.columnType.Equals(bg.aaj(), StringComparison.InvariantCultureIgnoreCase);
+        }
+
+        private static bool HasTotalType(MetadataFormats total)
+        {
+            return total.columnType.Equals(bg.aai(), StringComparison.InvariantCultureIgnoreCase);
+        }
+
+        private static bool HasSingleLineOfTextMultipleType(MetadataFormats singleLineOfTextMultiple)
+        {
+            return singleLineOfTextMultiple.columnType.Equals(bg.aah(), StringComparison.InvariantCultureIgnoreCase);
+        }
+
+        private static bool HasCounterType(MetadataFormats counter)
+        {
+            return counter.columnType.Equals(bg.aag(), StringComparison.InvariantCultureIgnoreCase);
+        }
+
+        private static bool HasHyperlinkPictureType(MetadataFormats hyperlinkPicture)
+        {
+            return hyperlinkPicture.columnType.Equals(bg.aaf(), StringComparison.InvariantCultureIgnoreCase);
+        }
+
+        private static bool HasBooleanType(MetadataFormats booleanValue)
+        {
+            return booleanValue.columnType.Equals(bg.aae(), StringComparison.InvariantCultureIgnoreCase);
+        }
+
+        private static bool HasPictureType(MetadataFormats picture)
+        {
+            return picture.columnType.Equals(bg.aad(), StringComparison.InvariantCultureIgnoreCase);
+        }
+        #endregion 
+
+
+        private static string GetSearchResultValue(DataRow searchResultRow)
+        {
+            return searchResultRow.Field<string>(bg.ahh());
+        }
+
+        private static bool HasSearchResultMarker(DataRow sorted)
+        {
+            // A null field value makes Contains throw, so this suits only rows where the field is
+            // set.
+            return sorted.Field<string>(bg.ahh()).Contains(bg.ahi());
+        }
+
+        private static string GetPermissionKindName(PermissionKind kinds)
+        {
+            return kinds.ToString();
+        }
+
+        private static string GetStructuralObjectClass(System.DirectoryServices.AccountManagement.Principal x)
+        {
+            return x.StructuralObjectClass;
+        }
+
+        private static bool IsMatchingScope(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
+        {
+            // This comparison uses the current culture and is case-sensitive.
+            return scopes.ytPx1Z().Equals(bg.ahg(), StringComparison.CurrentCulture);
+        }
+
+        private static string GetScopeValue(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
+        {
+            return scopes.__n75d6f53eed260574c386292f();
+        }
+
+        private static bool IsMatchingScopeForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
+        {
+            return scopes.ytPx1Z().Equals(bg.ahg(), StringComparison.CurrentCulture);
+        }
+
+        private static string GetScopeValueForSelection(__nb4d7df16034c50d179745818.__n60c1ef974dd1354a77bbc029 scopes)
+        {
+            return scopes.__n75d6f53eed260574c386292f();
+        }
+
+        /// <summary>
+        /// The static constructor sets gn and go once, before any instance is used.
+        /// </summary>
+        static j8osm()
+        {
+            gn = bg.ahe();
+            go = bg.ahf();
+        }
+    }
+}

@@ -1,0 +1,1198 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.IO;
+using System.Threading.Tasks;
+using System.Web;
+using System.Web.Services.Protocols;
+
+using Pelvera.SPListX.Exporting.Model;
+
+namespace EvriBex
+{
+    public partial class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    {
+        /// <summary>
+        /// Resolves an address to a remote object. Returns null on any failure, and the failure
+        /// text is left in xmw2z. objectType is reset first, so a caller that receives null still
+        /// sees the reset value and not one left over from a previous call.
+        /// </summary>
+        private object WLqt4Z(string url, __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94 session, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType)
+        {
+            object remoteObject = null;
+            try
+            {
+                {
+                    {
+                        objectType = (Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType)(0);
+                        string message = string.Empty;
+                        ppyWz = session.__nf0aee4889e3db025d72c081c(url, ref message, (usynL.__nf8556c77ce787ead4d373311)null);
+                        // This first tries the connection opened for this address. If that yields
+                        // nothing, it falls back to the object resolver of the session.
+                        remoteObject = ppyWz.__n86160922911807d518cf89cb(url, ref objectType);
+                        if (remoteObject == null)
+                        {
+                            remoteObject = session.__n54c1ce1ba6fc50634c15c081().__n86160922911807d518cf89cb(url, ref objectType);
+                        }
+                    }
+                }
+            }
+            catch (SoapException soapException)
+            {
+                {
+                    // For SOAP faults, the detail element carries the server's own error text,
+                    // which is often more specific than the exception message. It is logged
+                    // together with the message.
+                    xmw2z = soapException.Detail.Value;
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.azs(), bg.azt(), new object[]
+                    {
+                        url,
+                        xmw2z,
+                        soapException.Message
+                    });
+                }
+            }
+            catch (Exception exception)
+            {
+                {
+                    xmw2z = exception.Message;
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.azs(), bg.azt(), new object[]
+                    {
+                        url,
+                        exception.Message
+                    });
+                }
+            }
+            finally
+            {
+                // The connection opened here is always disposed and cleared, even on failure, so
+                // ppyWz is null once this method returns.
+                if (ppyWz != null)
+                {
+                    {
+                        ppyWz.Dispose();
+                        ppyWz = null;
+                    }
+                }
+            }
+            return remoteObject;
+        }
+
+        /// <summary>
+        /// Writes the metadata file for a list, for one view when viewId is not empty. hy is
+        /// rebuilt on every path as a map from each column key to its wrapper. The first column
+        /// with a given key wins, and later duplicates are skipped.
+        /// </summary>
+        private void qeT5FZ(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list, System.Guid viewId, string path)
+        {
+            string metadataFilePath = "";
+            List<MetadataColumn> metadataColumns = new List<MetadataColumn>();
+            ListViewInformation listViewInformation = new ListViewInformation();
+            string viewName = null;
+            // An empty viewId means that the whole list is exported and the column set is rebuilt
+            // from the configured metadata columns.
+            if (!viewId.Equals(System.Guid.Empty))
+            {
+                {
+                    __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view;
+                    if (list.woNtw().ALLRTZ(viewId))
+                    {
+                        {
+                            view = list.woNtw().__ne4c57ab5376b93f4b1464415(viewId);
+                            viewName = view.BYp5WZ();
+                            var viewColumns = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+                            hy = new Hashtable();
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in view.P4eYRZ())
+                            {
+                                {
+                                    viewColumns.Add(column);
+                                    if (!hy.Contains(column.d6vDpZ()))
+                                    {
+                                        {
+                                            hy.Add(column.d6vDpZ(), new ak(column));
+                                        }
+                                    }
+                                    metadataColumns.Add(new MetadataColumn(column));
+                                }
+                            }
+                            // The column set is replaced with one limited to exactly the view's
+                            // columns, so later writers see the same columns as metadataColumns.
+                            br3p0Z = new eVnf1Z(list, viewColumns.AsReadOnly());
+                        }
+                    }
+                    else
+                    {
+                        {
+                            // The requested view was not found. This switches the naming rule to
+                            // the file-name mask and reuses the column set already held in br3p0Z.
+                            // metadataColumns stays empty in this case.
+                            hw.Metadata.MetadataFileNameMaskSelection = MetadataOptions.MetadataFileNameConventions.UseFileNameMask;
+                            viewName = string.Empty;
+                            hy = new Hashtable();
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.bqy)
+                            {
+                                {
+                                    if (!hy.Contains(column.d6vDpZ()))
+                                    {
+                                        {
+                                            hy.Add(column.d6vDpZ(), new ak(column));
+                                        }
+                                    }
+                                }
+                            }
+                        }
+                    }
+                }
+            }
+            else
+            {
+                {
+                    // Rebuilding the column set here also closes any open writer and disposes the
+                    // previous column set. For that reason it must run before the writer is
+                    // created below.
+                    CwoPMZ(drDtpZ, ref br3p0Z, false);
+                    hy = new Hashtable();
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.bqy)
+                    {
+                        {
+                            if (!hy.Contains(column.d6vDpZ()))
+                            {
+                                {
+                                    hy.Add(column.d6vDpZ(), new ak(column));
+                                }
+                            }
+                            metadataColumns.Add(new MetadataColumn(column));
+                        }
+                    }
+                }
+            }
+            if (hw.Metadata.CreateMetadataFile)
+            {
+                try
+                {
+                    {
+                        if (hw.Metadata.UseListPathForMetadata)
+                        {
+                            {
+                                // This setting is persisted, so the export path stays set to this
+                                // list's folder for any later call that does not reset it.
+                                hw.Metadata.MetadataFileExportPath = Path.Combine(ia, list.BYp5WZ());
+                            }
+                        }
+                        // The folder is created only when the option allows it. Otherwise the
+                        // existence check below fails, and iq reports the problem instead of an
+                        // exception being thrown.
+                        if (!a.l.dt(hw.Metadata.MetadataFileExportPath) && hw.Metadata.CreateUnavailableFolder)
+                        {
+                            {
+                                a.l.lDpGfZ(hw.Metadata.MetadataFileExportPath);
+                            }
+                        }
+                        if (a.l.dt(hw.Metadata.MetadataFileExportPath))
+                        {
+                            {
+                                // Any writer left open from a previous list is closed before a new
+                                // one replaces it, so the earlier file is flushed and released.
+                                if (A8vZiZ != null)
+                                {
+                                    {
+                                        A8vZiZ.Close();
+                                        A8vZiZ = null;
+                                    }
+                                }
+                                try
+                                {
+                                    {
+                                        // Any format not listed leaves A8vZiZ null. The later
+                                        // calls on it would then throw and be caught, with the
+                                        // message stored in iq.
+                                        switch (hw.Metadata.MetadataFileFormat)
+                                        {
+                                            case MetadataOptions.MetadataFileType.CSV:
+                                                {
+                                                    {
+                                                        A8vZiZ = new aj(this);
+                                                    }
+                                                    break;
+                                                }
+
+                                            case MetadataOptions.MetadataFileType.MDB:
+                                                {
+                                                    {
+                                                        A8vZiZ = new iks19Z(this);
+                                                    }
+                                                    break;
+                                                }
+
+                                            case MetadataOptions.MetadataFileType.XLSX:
+                                                {
+                                                    {
+                                                        // The first XLSX writer is used only for one
+                                                        // particular ZLQ3L mode and only when search
+                                                        // buffering is off. Every other case uses the second
+                                                        // writer.
+                                                        if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
+                                                        {
+                                                            {
+                                                                A8vZiZ = new imJFq(this);
+                                                            }
+                                                        }
+                                                        else
+                                                        {
+                                                            {
+                                                                A8vZiZ = new Mou8UZ(this);
+                                                            }
+                                                        }
+                                                    }
+                                                    break;
+                                                }
+
+                                            case MetadataOptions.MetadataFileType.XML:
+                                                {
+                                                    {
+                                                        A8vZiZ = new jeeGe(this);
+                                                    }
+                                                    break;
+                                                }
+
+                                            case MetadataOptions.MetadataFileType.XMLDTD:
+                                                {
+                                                    {
+                                                        A8vZiZ = new NaK7n(this);
+                                                    }
+                                                    break;
+                                                }
+                                        }
+
+                                        var metadataFileName = string.Empty;
+                                        // A user name mask is expanded token by token. With no
+                                        // mask, the name is built from the list name, plus the
+                                        // cleaned view name when there is one.
+                                        if (!string.IsNullOrEmpty(hw.Metadata.MetadataFileName))
+                                        {
+                                            {
+                                                metadataFileName = hw.Metadata.MetadataFileName;
+                                                metadataFileName = metadataFileName.Replace(bg.abs(), list.BYp5WZ());
+                                                metadataFileName = metadataFileName.Replace(bg.acj(), list.__n75d6f53eed260574c386292f().ToString());
+                                                if (!string.IsNullOrEmpty(viewName))
+                                                {
+                                                    {
+                                                        metadataFileName = metadataFileName.Replace(bg.azo(), pe(viewName));
+                                                    }
+                                                }
+                                                else
+                                                {
+                                                    {
+                                                        // With no view, the view token is removed so that it
+                                                        // never appears literally in the file name.
+                                                        metadataFileName = metadataFileName.Replace(bg.azo(), string.Empty);
+                                                    }
+                                                }
+                                                // The current time is read separately for each
+                                                // token, so two tokens in one name may differ if the
+                                                // clock changes between the calls.
+                                                metadataFileName = metadataFileName.Replace(bg.azp(), System.DateTime.Now.ToString(bg.aby()));
+                                                metadataFileName = metadataFileName.Replace(bg.azq(), System.DateTime.Now.ToString(bg.abv()));
+                                                if (metadataFileName.Contains(bg.azr()))
+                                                {
+                                                    {
+                                                        var counter = 1;
+                                                        // The counter token is first replaced by a fixed
+                                                        // placeholder so that each attempt below can
+                                                        // substitute a fresh number into the same base name.
+                                                        metadataFileName = metadataFileName.Replace(bg.azr(), bg.acd());
+                                                        var candidateName = metadataFileName.Replace(bg.acd(), counter.ToString());
+                                                        // This candidate path is built with the same format
+                                                        // as the final path further down, so the existence
+                                                        // check tests the exact file that will be opened.
+                                                        var candidatePath = string.Format(bg.aez(), hw.Metadata.MetadataFileExportPath, candidateName, hw.Metadata.MetadataFileFormat);
+                                                        // Probes numbered names starting at 1 until one does
+                                                        // not exist, so an existing file is never reused; if
+                                                        // numbers 1 to 3 exist, the file gets number 4.
+                                                        while (a.k.dm(candidatePath))
+                                                        {
+                                                            {
+                                                                counter++;
+                                                                candidateName = metadataFileName.Replace(bg.acd(), counter.ToString());
+                                                                candidatePath = string.Format(bg.aez(), hw.Metadata.MetadataFileExportPath, candidateName, hw.Metadata.MetadataFileFormat);
+                                                            }
+                                                        }
+                                                        metadataFileName = candidateName;
+                                                    }
+                                                }
+                                            }
+                                        }
+                                        else
+                                        {
+                                            {
+                                                if (!string.IsNullOrEmpty(viewName))
+                                                {
+                                                    {
+                                                        metadataFileName = string.Format(bg.ҳ(), list.BYp5WZ(), pe(viewName));
+                                                    }
+                                                }
+                                                else
+                                                {
+                                                    {
+                                                        metadataFileName = string.Format(bg.azh(), list.BYp5WZ());
+                                                    }
+                                                }
+                                            }
+                                        }
+                                        // This runs synchronously. Parallel.Invoke with a single
+                                        // action returns only after expqW has finished. The step
+                                        // applies only when the connection reports true, both
+                                        // membership and permission export are enabled, and the
+                                        // list ID is not excluded through jn.
+                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()))
+                                        {
+                                            {
+                                                Parallel.Invoke
+                                                (
+                                                    new Action[]
+                                                    {
+                                                        delegate
+                                                        {
+                                                            expqW();
+                                                        },
+                                                    }
+                                                );
+                                            }
+                                        }
+                                        metadataFilePath = string.Format(bg.aez(), hw.Metadata.MetadataFileExportPath, metadataFileName, hw.Metadata.MetadataFileFormat);
+                                        // Append mode reopens an existing file without resetting
+                                        // counters or recording the file through oENLoZ. Only a
+                                        // newly created file gets those.
+                                        if (hw.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFilePath))
+                                        {
+                                            {
+                                                A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, hw.__n092b58ae8835945738faf618());
+                                                ph(list);
+                                                if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
+                                                {
+                                                    {
+                                                        var xmlFileWriter = new am(br3p0Z.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
+                                                        xmlFileWriter.vLxPR();
+                                                        xmlFileWriter.wTKg1();
+                                                    }
+                                                }
+                                            }
+                                        }
+                                        else
+                                        {
+                                            {
+                                                // CreateNew fails if the file already exists. That
+                                                // failure is caught below, and its message ends up
+                                                // in iq.
+                                                A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, hw.__n092b58ae8835945738faf618());
+                                                // A new file restarts both row counters at 1.
+                                                A8vZiZ.bqx = 1;
+                                                OpPMz = 1;
+                                                ph(list);
+                                                var relativePath = null as string;
+                                                lh = A8vZiZ.FileName;
+                                                if (!string.IsNullOrEmpty(NAS0d))
+                                                {
+                                                    {
+                                                        // Keeps the part after the first separator and then
+                                                        // cuts at the last occurrence of the second marker.
+                                                        // When the first separator is absent, IndexOf
+                                                        // returns -1 and the whole string is kept.
+                                                        relativePath = NAS0d.Substring(NAS0d.IndexOf(bg.adl()) + 1);
+                                                        var index = relativePath.LastIndexOf(bg.azj());
+                                                        if (index > -1)
+                                                        {
+                                                            {
+                                                                relativePath = relativePath.Remove(index);
+                                                            }
+                                                        }
+                                                    }
+                                                }
+                                                oENLoZ(list.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, metadataFileName, viewId, relativePath);
+                                                if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
+                                                {
+                                                    {
+                                                        var xmlFileWriter = new am(br3p0Z.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
+                                                        xmlFileWriter.vLxPR();
+                                                        xmlFileWriter.wTKg1();
+                                                    }
+                                                }
+                                            }
+                                        }
+                                        lYCbiZ = A8vZiZ.FileName;
+                                        listViewInformation.AvailableColumns = metadataColumns;
+                                        listViewInformation.MetadataPath = A8vZiZ.FileName;
+                                        listViewInformation.ViewName = viewName ?? string.Empty;
+                                        // Each metadata file is recorded only once in li, even
+                                        // when several views write to the same file.
+                                        if (!li.Exists((ListViewInformation item) => item.MetadataPath.Equals(A8vZiZ.FileName)))
+                                        {
+                                            {
+                                                li.Add(listViewInformation);
+                                            }
+                                        }
+                                        M4gJ8.Add(A8vZiZ.FileName);
+                                        lu++;
+                                        iq = kn;
+                                        // Permissions are written only when the connection reports
+                                        // true, export is on, the list is not excluded, and its
+                                        // address does not end with the ayn suffix. When the
+                                        // connection reports false, only a message is stored in
+                                        // kz.
+                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        {
+                                            {
+                                                op(list);
+                                            }
+                                        }
+                                        else
+                                        {
+                                            if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
+                                            {
+                                                {
+                                                    kz = bg.azk() + ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString() + bg.azl();
+                                                }
+                                            }
+                                        }
+                                    }
+                                }
+                                catch (System.Exception ex)
+                                {
+                                    {
+                                        iq = ex.Message;
+                                    }
+                                }
+                            }
+                        }
+                        else
+                        {
+                            {
+                                iq = bg.azm();
+                            }
+                        }
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    {
+                        iq = ex.Message;
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azb(), new object[]
+                        {
+                            bg.azn(),
+                            hw.Metadata.MetadataFileExportPath,
+                            ex.Message
+                        });
+                    }
+                }
+            }
+        }
+
+        /// <summary>
+        /// Overload used for per-file or per-list metadata. Unlike the view overload, this one can
+        /// resume a file that is already known, using the stored name, writer mode and row counter.
+        /// </summary>
+        private void qeT5FZ(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list, string fileName)
+        {
+            var metadataFilePath = "";
+            if (hw.Metadata.CreateMetadataFile)
+            {
+                try
+                {
+                    {
+                        if (hw.Metadata.UseListPathForMetadata)
+                        {
+                            {
+                                // In this overload the export path becomes ia itself, without the
+                                // list name added as a subfolder.
+                                hw.Metadata.MetadataFileExportPath = ia;
+                            }
+                        }
+                        if (!a.l.dt(hw.Metadata.MetadataFileExportPath) && hw.Metadata.CreateUnavailableFolder)
+                        {
+                            {
+                                a.l.lDpGfZ(hw.Metadata.MetadataFileExportPath);
+                            }
+                        }
+                        if (a.l.dt(hw.Metadata.MetadataFileExportPath))
+                        {
+                            {
+                                if (A8vZiZ != null)
+                                {
+                                    {
+                                        A8vZiZ.Close();
+                                        A8vZiZ = null;
+                                    }
+                                }
+                                try
+                                {
+                                    {
+                                        switch (hw.Metadata.MetadataFileFormat)
+                                        {
+                                            case MetadataOptions.MetadataFileType.CSV:
+                                                {
+                                                    {
+                                                        A8vZiZ = new aj(this);
+                                                    }
+                                                    break;
+                                                }
+
+                                            case MetadataOptions.MetadataFileType.MDB:
+                                                {
+                                                    {
+                                                        A8vZiZ = new iks19Z(this);
+                                                    }
+                                                    break;
+                                                }
+
+                                            case MetadataOptions.MetadataFileType.XLSX:
+                                                {
+                                                    {
+                                                        if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
+                                                        {
+                                                            {
+                                                                A8vZiZ = new imJFq(this);
+                                                            }
+                                                        }
+                                                        else
+                                                        {
+                                                            {
+                                                                A8vZiZ = new Mou8UZ(this);
+                                                            }
+                                                        }
+                                                    }
+                                                    break;
+                                                }
+
+                                            case MetadataOptions.MetadataFileType.XML:
+                                                {
+                                                    {
+                                                        A8vZiZ = new jeeGe(this);
+                                                    }
+                                                    break;
+                                                }
+
+                                            case MetadataOptions.MetadataFileType.XMLDTD:
+                                                {
+                                                    {
+                                                        A8vZiZ = new NaK7n(this);
+                                                    }
+                                                    break;
+                                                }
+                                        }
+
+                                        var metadataFileName = string.Empty;
+                                        // A per-file name is used only when that option is on and
+                                        // a file name is given. Otherwise the name is built from
+                                        // the list's name and ID.
+                                        if (hw.Metadata.CreateMetadataForEachFile && !string.IsNullOrEmpty(fileName))
+                                        {
+                                            {
+                                                metadataFileName = string.Format(bg.azh(), pe(fileName));
+                                            }
+                                        }
+                                        else
+                                        {
+                                            {
+                                                metadataFileName = string.Format(bg.azi(), list.BYp5WZ(), list.__n75d6f53eed260574c386292f());
+                                            }
+                                        }
+                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.CreateMembersipFile && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()))
+                                        {
+                                            {
+                                                Parallel.Invoke
+                                                (
+                                                    new Action[]
+                                                    {
+                                                        delegate
+                                                        {
+                                                            expqW();
+                                                        },
+                                                    }
+                                                );
+                                            }
+                                        }
+                                        metadataFilePath = string.Format(bg.aez(), hw.Metadata.MetadataFileExportPath, metadataFileName, hw.Metadata.MetadataFileFormat);
+                                        // A file that exists and is known to oq is resumed. It is
+                                        // opened under the stored name hu with the stored mode
+                                        // QjnIy, and row numbering continues from OpPMz.
+                                        if (System.IO.File.Exists(metadataFilePath) && oq(list.__na125081a0ea7a5c88b26f709(), System.Guid.Empty, metadataFilePath))
+                                        {
+                                            {
+                                                A8vZiZ.bqx = OpPMz;
+                                                A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, hu, list.BYp5WZ(), System.IO.FileMode.Open, true, QjnIy);
+                                                ph(list);
+                                            }
+                                        }
+                                        else
+                                        {
+                                            {
+                                                // The file exists but is not known. It is appended
+                                                // to if appending is on, or recreated if overwriting
+                                                // is on. With neither option, no Open call happens
+                                                // here, and the writer's FileName is still used
+                                                // below.
+                                                if (System.IO.File.Exists(metadataFilePath))
+                                                {
+                                                    {
+                                                        if (hw.Metadata.AppendMetadataFile)
+                                                        {
+                                                            {
+                                                                A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, ZLQ3L);
+                                                                ph(list);
+                                                            }
+                                                        }
+                                                        else
+                                                        {
+                                                            if (hw.Metadata.OverwriteMetadataFile)
+                                                            {
+                                                                {
+                                                                    // This is CreateNew even though the file exists, so
+                                                                    // with this option the open throws. The exception is
+                                                                    // caught below, and its message is stored in iq.
+                                                                    A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
+                                                                    ph(list);
+                                                                }
+                                                            }
+                                                        }
+                                                        var relativePath = null as string;
+                                                        lh = A8vZiZ.FileName;
+                                                        if (!string.IsNullOrEmpty(NAS0d))
+                                                        {
+                                                            {
+                                                                relativePath = NAS0d.Substring(NAS0d.IndexOf(bg.adl()) + 1);
+                                                                var index = relativePath.LastIndexOf(bg.azj());
+                                                                if (index > -1)
+                                                                {
+                                                                    {
+                                                                        relativePath = relativePath.Remove(index);
+                                                                    }
+                                                                }
+                                                            }
+                                                        }
+                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
+                                                        {
+                                                            {
+                                                                var xmlFileWriter = new am(br3p0Z.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
+                                                                xmlFileWriter.vLxPR();
+                                                                xmlFileWriter.wTKg1();
+                                                            }
+                                                        }
+                                                    }
+                                                }
+                                                else
+                                                {
+                                                    {
+                                                        A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
+                                                        ph(list);
+                                                        var relativePath = null as string;
+                                                        lh = A8vZiZ.FileName;
+                                                        if (!string.IsNullOrEmpty(NAS0d))
+                                                        {
+                                                            {
+                                                                relativePath = NAS0d.Substring(NAS0d.IndexOf(bg.adl()) + 1);
+                                                                var index = relativePath.LastIndexOf(bg.azj());
+                                                                if (index > -1)
+                                                                {
+                                                                    {
+                                                                        relativePath = relativePath.Remove(index);
+                                                                    }
+                                                                }
+                                                            }
+                                                        }
+                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
+                                                        {
+                                                            {
+                                                                var xmlFileWriter = new am(br3p0Z.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
+                                                                xmlFileWriter.vLxPR();
+                                                                xmlFileWriter.wTKg1();
+                                                            }
+                                                        }
+                                                    }
+                                                }
+                                            }
+                                        }
+                                        lYCbiZ = A8vZiZ.FileName;
+                                        // This overload resets the list of view information
+                                        // instead of adding to it, so earlier entries are
+                                        // discarded.
+                                        li = new List<ListViewInformation>();
+                                        lu++;
+                                        iq = kn;
+                                        if (ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission && !jn.Contains(list.__n75d6f53eed260574c386292f().ToString()) && !list.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                        {
+                                            {
+                                                op(list);
+                                            }
+                                        }
+                                        else
+                                        {
+                                            if (!ppyWz.__n3bb7b983834f2523ff7a01f9() && hw.PermissionOptions.ExportPermission)
+                                            {
+                                                {
+                                                    kz = bg.azk() + ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString() + bg.azl();
+                                                }
+                                            }
+                                        }
+                                    }
+                                }
+                                catch (System.Exception ex)
+                                {
+                                    {
+                                        iq = ex.Message;
+                                    }
+                                }
+                            }
+                        }
+                        else
+                        {
+                            {
+                                iq = bg.azm();
+                            }
+                        }
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    {
+                        iq = ex.Message;
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azb(), new object[]
+                        {
+                            bg.azn(),
+                            hw.Metadata.MetadataFileExportPath,
+                            ex.Message
+                        });
+                    }
+                }
+            }
+        }
+
+        /// <summary>
+        /// Writes up to two permission rows: one for the site and one for the list. The id and
+        /// E9JvAZ columns are cleared after each row so their values do not carry over into the
+        /// next data row. Errors are logged and never rethrown.
+        /// </summary>
+        private void op(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
+        {
+            try
+            {
+                {
+                    if (hw.PermissionOptions.ExportSitePermissions)
+                    {
+                        {
+                            A8vZiZ.hEjtvZ(ic, list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
+                            A8vZiZ.hEjtvZ(ie, ia);
+                            A8vZiZ.hEjtvZ(id, qa(true, false, list));
+                            if (hw.PermissionOptions.CreateInheritedColumn)
+                            {
+                                {
+                                    if (siteandlistuniqueRoleAssignment)
+                                    {
+                                        {
+                                            A8vZiZ.hEjtvZ(E9JvAZ, bg.aux());
+                                        }
+                                    }
+                                    else
+                                    {
+                                        {
+                                            A8vZiZ.hEjtvZ(E9JvAZ, bg.auy());
+                                        }
+                                    }
+                                }
+                            }
+                            // The values must be set before the row is committed by these two
+                            // calls. The fields are cleared only after the commit.
+                            A8vZiZ.__na6d1418037554e03621158fd();
+                            A8vZiZ.D9k1V();
+                            A8vZiZ.hEjtvZ(id, "");
+                            A8vZiZ.hEjtvZ(E9JvAZ, "");
+                        }
+                    }
+                    if (hw.PermissionOptions.ExportListPermissions)
+                    {
+                        {
+                            A8vZiZ.hEjtvZ(ic, list.__na125081a0ea7a5c88b26f709());
+                            A8vZiZ.hEjtvZ(ie, ia);
+                            A8vZiZ.hEjtvZ(id, qa(false, true, list));
+                            if (hw.PermissionOptions.CreateInheritedColumn)
+                            {
+                                {
+                                    if (siteandlistuniqueRoleAssignment)
+                                    {
+                                        {
+                                            A8vZiZ.hEjtvZ(E9JvAZ, bg.aux());
+                                        }
+                                    }
+                                    else
+                                    {
+                                        {
+                                            A8vZiZ.hEjtvZ(E9JvAZ, bg.auy());
+                                        }
+                                    }
+                                }
+                            }
+                            A8vZiZ.__na6d1418037554e03621158fd();
+                            A8vZiZ.D9k1V();
+                            A8vZiZ.hEjtvZ(id, "");
+                            A8vZiZ.hEjtvZ(E9JvAZ, "");
+                        }
+                    }
+                }
+            }
+            catch (System.Exception ex)
+            {
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azg(), ex.Message);
+                }
+            }
+        }
+
+        /// <summary>
+        /// Looks up a stored row by list name, view ID and file path. On a match, it loads the
+        /// stored name, the mode and the row counter into fields and returns true. Any error gives
+        /// false.
+        /// </summary>
+        private bool oq(string listName, System.Guid viewId, string metadataFilePath)
+        {
+            bool result = false;
+            try
+            {
+                {
+                    if (zTROh.Rows.Count > 0)
+                    {
+                        {
+                            var dataRow = zTROh.Rows.Find(new object[]
+                            {
+                                listName,
+                                viewId,
+                                metadataFilePath
+                            });
+                            if (dataRow != null)
+                            {
+                                {
+                                    hu = dataRow[bg.ate()].ToString();
+                                    QjnIy = dataRow[bg.atg()].ToString();
+                                    try
+                                    {
+                                        {
+                                            // A counter that is missing or cannot be parsed falls
+                                            // back to 1, so a resumed file never starts numbering
+                                            // from 0.
+                                            if (!int.TryParse(dataRow[bg.ata()].ToString(), out OpPMz))
+                                            {
+                                                {
+                                                    OpPMz = 1;
+                                                }
+                                            }
+                                        }
+                                    }
+                                    catch (System.Exception ex)
+                                    {
+                                        {
+                                            OpPMz = 1;
+                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.aze(), ex.Message);
+                                        }
+                                    }
+                                    result = true;
+                                }
+                            }
+                            else
+                            {
+                                {
+                                    result = false;
+                                }
+                            }
+                        }
+                    }
+                    else
+                    {
+                        {
+                            result = false;
+                        }
+                    }
+                }
+            }
+            catch (System.Exception ex)
+            {
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azf(), ex.Message);
+                }
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Closes the current writer and disposes the given column set and jk, then builds a new
+        /// column set. reset also runs re first. columnSet is passed by ref so that the caller's
+        /// field is replaced.
+        /// </summary>
+        private void CwoPMZ(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list, ref eVnf1Z columnSet, bool reset)
+        {
+            if (reset)
+            {
+                {
+                    re();
+                }
+            }
+            if (A8vZiZ != null)
+            {
+                {
+                    A8vZiZ.Close();
+                    A8vZiZ = null;
+                }
+            }
+            if (columnSet != null)
+            {
+                {
+                    columnSet.Dispose();
+                    columnSet = null;
+                }
+            }
+            if (jk != null)
+            {
+                {
+                    jk.Dispose();
+                    jk = null;
+                }
+            }
+            // The view-limited column set is used for view metadata, and also for physical-file
+            // export without a metadata file when a view option is set.
+            if (hw.Metadata.MetadataType == MetadataOptions.ExportMetadataType.View || (hw.FileOptions.ExportPhysicalFile && !hw.Metadata.CreateMetadataFile && hw.ViewOptions.ViewOptionType != 0))
+            {
+                {
+                    columnSet = new eVnf1Z(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, true);
+                }
+            }
+            else
+            {
+                {
+                    columnSet = new eVnf1Z(list, hw.Metadata.MetadataColumns.AsReadOnly(), hw.Metadata.ExportMetadataColumns, false);
+                }
+            }
+            le = columnSet.Eeava;
+            // The column map is rebuilt only when metadata columns are exported. Otherwise hy
+            // keeps its previous contents.
+            if (hw.Metadata.ExportMetadataColumns != 0)
+            {
+                {
+                    if (hy != null)
+                    {
+                        {
+                            hy.Clear();
+                            hy = null;
+                        }
+                    }
+                    try
+                    {
+                        {
+                            hy = new Hashtable();
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in columnSet.bqy)
+                            {
+                                {
+                                    if (!hy.ContainsKey(column.d6vDpZ()))
+                                    {
+                                        {
+                                            hy.Add(column.d6vDpZ(), new ak(column));
+                                        }
+                                    }
+                                }
+                            }
+                        }
+                    }
+                    catch (System.Exception ex)
+                    {
+                        {
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azb(), new object[]
+                            {
+                                bg.azc(),
+                                ex.Message
+                            });
+                        }
+                    }
+                    finally
+                    {
+                        // This is in finally so that a non-empty Eeava message is recorded even if
+                        // building the map failed. xmw2z is set again after rb, so the same text
+                        // reaches pq.
+                        if (!string.IsNullOrEmpty(le))
+                        {
+                            {
+                                lf = list.BYp5WZ();
+                                OOkLy = 1;
+                                kt = list.__na125081a0ea7a5c88b26f709();
+                                E1WXf = list.__na125081a0ea7a5c88b26f709();
+                                bWxRE = 1;
+                                xmw2z = le;
+                                lj = string.Concat(bg.azd(), list.__na125081a0ea7a5c88b26f709(), bg.ο());
+                                rb();
+                                xmw2z = le;
+                                pq(E1WXf, ku, 0.0, 0.0, 0.0, 0.0);
+                            }
+                        }
+                    }
+                }
+            }
+        }
+
+        private bool bqj
+        {
+            get
+            {
+                return __na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ() && bqm && !bqn;
+            }
+        }
+
+        /// <summary>
+        /// Rounds a byte count to whole kilobytes, with a floor of 1 for any positive size: 0 or
+        /// less gives 0, 500 gives 1, 1024 gives 1, 1536 gives 2 (1.5 rounds to even), 2560 gives
+        /// 2, 3584 gives 4.
+        /// </summary>
+        private double ot(double size)
+        {
+            double result;
+            if (size <= 0.0)
+            {
+                {
+                    result = 0.0;
+                }
+            }
+            else
+            {
+                {
+                    // Written as "not greater than" so that any positive size up to and including
+                    // 1024 reports 1 rather than rounding down to 0.
+                    if (!(size > 1024.0))
+                    {
+                        {
+                            result = 1.0;
+                        }
+                    }
+                    else
+                    {
+                        {
+                            result = Math.Round(size / 1024.0);
+                        }
+                    }
+                }
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Joins a base path and a name with a separator, unless the base is empty or already ends
+        /// with one. For example, a base of "a" becomes "a" followed by the separator and then the
+        /// name.
+        /// </summary>
+        private string ou(string basePath, string name)
+        {
+            var text = basePath;
+            if (text != string.Empty && !text.EndsWith(bg.ү()))
+            {
+                {
+                    text += bg.aza();
+                }
+            }
+            text += name;
+            return text;
+        }
+
+        /// <summary>
+        /// If the builder cannot be created, it stays null, and ToString then throws to the caller
+        /// despite the catch.
+        /// </summary>
+        private string hk2WK()
+        {
+            System.Text.StringBuilder stringBuilder = null as System.Text.StringBuilder;
+            try
+            {
+                {
+                    stringBuilder = new System.Text.StringBuilder();
+                    stringBuilder.AppendLine(bg.ayu());
+                    stringBuilder.AppendLine(bg.ayv());
+                    stringBuilder.AppendLine(bg.ayw());
+                    stringBuilder.AppendLine(bg.ayx());
+                    stringBuilder.AppendLine(bg.ayy());
+                }
+            }
+            catch (System.Exception ex)
+            {
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.ayz(), ex.Message);
+                }
+            }
+            return stringBuilder.ToString();
+        }
+
+        /// <summary>
+        /// Decodes an escaped address. If strict unescaping throws, it logs the value and falls
+        /// back to form-style decoding, in which "+" also becomes a space. If that fails too, it
+        /// returns an empty string.
+        /// </summary>
+        private string ov(string value)
+        {
+            string result = string.Empty;
+            try
+            {
+                {
+                    result = Uri.UnescapeDataString(value);
+                }
+            }
+            catch (System.Exception ex)
+            {
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.ayt(), new object[]
+                    {
+                        value,
+                        ex.Message
+                    });
+                    try
+                    {
+                        {
+                            result = HttpUtility.UrlDecode(value);
+                        }
+                    }
+                    catch (System.Exception)
+                    {
+                        {
+                            result = string.Empty;
+                        }
+                    }
+                }
+            }
+            return result;
+        }
+
+        public bool bqk
+        {
+            get
+            {
+                return it;
+            }
+            set
+            {
+                it = value;
+            }
+        }
+
+        /// <summary>
+        /// Resets the timing and status fields at the start of a run. oy clears only the two status
+        /// texts.
+        /// </summary>
+        private void ox()
+        {
+            jc = 0.0;
+            jd = System.DateTime.Now;
+            HxMKR = System.DateTime.Now;
+            jf = 0.0;
+            km = string.Empty;
+            kn = string.Empty;
+        }
+
+        private void oy()
+        {
+            km = string.Empty;
+            kn = string.Empty;
+        }
+    }
+}

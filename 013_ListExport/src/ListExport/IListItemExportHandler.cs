@@ -1,0 +1,15 @@
+using Pelvera.SPListX.Exporting.ProcessManagement;
+
+namespace ListExport
+{
+	/// <summary>
+	/// Tells which kind of list entry a handler exports.
+	/// </summary>
+	public interface IListItemExportHandler
+	{
+        //
+        // Summary:
+        //     Gets the export handler type.
+        ListItemExportHandlerType ExportHandlerType { get; }
+    }
+}

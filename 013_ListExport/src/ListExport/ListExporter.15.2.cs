@@ -1,0 +1,895 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using Diagnostics;
+using Pelvera.SharePoint.Remoting;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+
+namespace ListExport
+{
+    public partial class ListExporter : ExportJobBase, IMetadataTracker, ExportHostModel.IExportCallbacks
+    {
+        internal partial class SearchResultExporter : ISearchResultExporter
+        {
+            internal SearchResultExporter(ListExporter exporter)
+            {
+                this.pv = exporter;
+            }
+            /// <summary>
+            /// Exports one search hit given by its address. A null or empty url does nothing.
+            /// Errors are logged and not rethrown, and hh is always restored to its value on entry.
+            /// </summary>
+            public void ExportSearchResult(string url)
+            {
+                string nodeUrl = string.Empty;
+                string nodeName = string.Empty;
+                bool suppressError = false;
+                string fileName = string.Empty;
+                string savedDestination = string.Empty;
+                if (!string.IsNullOrEmpty(url))
+                {
+                    // Cuts the url at the last occurrence of the marker, so everything from that
+                    // point on is dropped.
+                    if (url.Contains(StringTable.ReadText025()))
+                        url = url.Substring(0, url.LastIndexOf(StringTable.ReadText025()));
+
+                    this.pv.mnq5sZ = this.pv.UnescapeValue(url);
+                    this.pv.QHQfc = this.pv.mnq5sZ;
+                    this.pv.KSsPu = this.pv.mnq5sZ;
+                    this.pv.YkOpB = false;
+                    try
+                    {
+                        RemoteObjectType objectType = new RemoteObjectType();
+                        object remoteListObject = null;
+                        // Saved here so the finally block can put hh back even if the export below
+                        // changes it or throws.
+                        savedDestination = this.pv.hh;
+                        fileName = this.pv.FormatFileName(null);
+                        // A new connection and lookup happen only when no target is remembered
+                        // yet, or the new target differs from it (case-insensitive, invariant
+                        // culture) and the helper check on the lower-cased values fails. Otherwise
+                        // the drDtpZ and ppyWz left by the previous call are reused as they are.
+                        if (this.pv.JQZYnZ == string.Empty || (string.Compare(this.pv.JQZYnZ, this.pv.KSsPu, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.KSsPu.ToLower(), this.pv.JQZYnZ.ToLower() + StringTable.ReadText026())))
+                        {
+
+                            this.pv.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+
+                            this.pv.dn = StringTable.ReadText027();
+                            this.pv.dp = StringTable.ReadText028();
+                            this.pv.E1WXf = this.pv.KSsPu;
+                            this.pv.dq = this.pv.KSsPu;
+                            this.pv.ec = "";
+                            this.pv.OOkLy = 1;
+                            this.pv.dr = this.pv.hh;
+                            this.pv.dz = StringTable.ң();
+                            this.pv.ea = StringTable.ң();
+
+                            // Runs after the fields above are set, so it sees this job's values.
+                            this.pv.Lrplb();
+
+                            this.pv.hd = new ExportModel.RemoteClientFactory(this.pv.ck, this.pv.cn(), this.pv.cm, this.pv.he.SourceSite.Provider, this.pv.OVau3Z);
+                            // The factory must be configured before FetchRemoteObject uses it.
+                            this.pv.hd.Hhb6wZ(ConnectionType.ADO);
+
+                            remoteListObject = this.pv.FetchRemoteObject(this.pv.mnq5sZ, this.pv.hd, ref objectType);
+
+                            // Lookup failure: records status -700, writes the item row, the
+                            // summary row and the data set file, and then logs the object type and
+                            // the target. Nothing is exported afterwards unless drDtpZ or ppyWz
+                            // still holds an earlier value.
+                            if (remoteListObject == null || objectType == RemoteObjectType.None)
+                            {
+                                this.pv.drDtpZ = null;
+                                this.pv.bWxRE = -700;
+                                this.pv.du = StringTable.ReadText029();
+                                this.pv.xmw2z = StringTable.ReadText030();
+                                this.pv.OOkLy = 0;
+                                this.pv.jt();
+                                this.pv.AddOrUpdateItemRow(this.pv.E1WXf, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
+                                this.pv.SaveSummaryRow();
+                                this.pv.YkOpB = true;
+                                this.pv.du = StringTable.ReadText031();
+                                this.pv.SaveDataSetFile();
+                                LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText032(), new object[] { objectType.ToString(), this.pv.KSsPu });
+                            }
+                            else
+                            {
+                                // For a site, any earlier ppyWz is disposed first, so only one
+                                // instance is held at a time.
+                                if (objectType == RemoteObjectType.Site)
+                                {
+                                    if (this.pv.ppyWz != null)
+                                    {
+                                        this.pv.ppyWz.Dispose();
+                                        this.pv.ppyWz = null;
+                                    }
+
+                                    this.pv.ppyWz = (__n9571a7e38acef1757c493517.ListNode)remoteListObject;
+                                }
+                                else
+                                {
+                                    this.pv.fz = "";
+                                    this.pv.eh = StringTable.ReadText017();
+
+                                    // Each branch below sets drDtpZ, ppyWz and KSsPu from the
+                                    // fetched object or from the list that owns it.
+                                    if (objectType == RemoteObjectType.List)
+                                    {
+                                        this.pv.drDtpZ = null;
+                                        this.pv.drDtpZ = (__n9571a7e38acef1757c493517.ExportContext)remoteListObject;
+                                        this.pv.ppyWz = this.pv.drDtpZ.KsvQaZ();
+                                        this.pv.KSsPu = this.pv.drDtpZ.__na125081a0ea7a5c88b26f709();
+                                    }
+                                    else if (objectType == RemoteObjectType.Folder)
+                                    {
+
+                                        __n9571a7e38acef1757c493517.DocumentRecord folderRecord = (__n9571a7e38acef1757c493517.DocumentRecord)remoteListObject;
+                                        this.pv.drDtpZ = folderRecord.xmaZdZ();
+                                        this.pv.ppyWz = this.pv.drDtpZ.KsvQaZ();
+                                        this.pv.KSsPu = this.pv.drDtpZ.__na125081a0ea7a5c88b26f709();
+                                        // This overwrites the value set just above, so KSsPu ends
+                                        // up as the folder's own value.
+                                        this.pv.KSsPu = folderRecord.__na125081a0ea7a5c88b26f709();
+                                    }
+                                    else if (objectType == RemoteObjectType.Item)
+                                    {
+                                        __n9571a7e38acef1757c493517.ExportItemInfo itemInfo = (__n9571a7e38acef1757c493517.ExportItemInfo)remoteListObject;
+                                        this.pv.drDtpZ = itemInfo.xmaZdZ();
+                                        this.pv.ppyWz = itemInfo.KsvQaZ();
+                                        this.pv.KSsPu = itemInfo.__na125081a0ea7a5c88b26f709();
+                                    }
+                                    else if (objectType == RemoteObjectType.Page)
+                                    {
+                                        __n9571a7e38acef1757c493517.ExportItem page = (__n9571a7e38acef1757c493517.ExportItem)remoteListObject;
+                                        this.pv.drDtpZ = page.xmaZdZ();
+                                        this.pv.ppyWz = this.pv.drDtpZ.KsvQaZ();
+                                        this.pv.KSsPu = page.__na125081a0ea7a5c88b26f709();
+                                    }
+                                }
+
+                                if (this.pv.drDtpZ != null)
+                                {
+                                    this.pv.InitializeExport(this.pv.drDtpZ, ref this.pv.br3p0Z, true);
+
+                                    // Remembered so that a later call for the same target skips
+                                    // the reconnect check above.
+                                    this.pv.JQZYnZ = this.pv.drDtpZ.__na125081a0ea7a5c88b26f709();
+
+                                    // The filter is rebuilt only when at least one of the list,
+                                    // folder or item rules applies a condition. ge is cleared
+                                    // first so no text from an earlier job carries over.
+                                    if (this.pv.he.ListRuleSettings.ApplyExportCondition || this.pv.he.FolderRuleSettings.ApplyExportCondition || this.pv.he.ItemRuleSettings.ApplyExportCondition)
+                                    {
+                                        this.pv.ge = "";
+                                        this.pv.BuildCamlFilter(this.pv.he.FolderMetadataRules);
+                                        this.pv.BuildCamlFilterDisplay(this.pv.he.ItemMetadataRules);
+                                    }
+
+                                    if (this.pv.he.Metadata.LateMetadateFileCreation)
+                                        this.pv.ExportMetadata(this.pv.drDtpZ, "");
+                                }
+                                else
+                                {
+                                    if (suppressError == false)
+                                    {
+                                        this.pv.JQZYnZ = string.Empty;
+                                        this.pv.bWxRE = -700;
+                                        this.pv.du = StringTable.ReadText033();
+                                        this.pv.jt();
+                                        this.pv.AddOrUpdateItemRow(this.pv.E1WXf, this.pv.dr, 0.0, 0.0, 0.0, 0.0);
+                                        this.pv.SaveSummaryRow();
+                                        this.pv.du = StringTable.ReadText034();
+                                        this.pv.eg = StringTable.ReadText035();
+
+                                        this.pv.SaveDataSetFile();
+                                    }
+                                    else
+                                        this.pv.JQZYnZ = string.Empty;
+                                }
+                            }
+                        }
+
+                        // With a resolved list, the search results are exported. With only a site,
+                        // a folder node with a non-empty Guid is exported as a folder, and
+                        // otherwise the whole list node is exported.
+                        if (this.pv.drDtpZ != null)
+                        {
+                            this.pv.AddExportColumns();
+                            this.pv.ExportSearchResults("", objectType, remoteListObject);
+                        }
+                        else if (this.pv.ppyWz != null)
+                        {
+                            __n9571a7e38acef1757c493517.FolderNode folderNode = this.pv.ppyWz.B6Xkh();
+
+                            if (folderNode != null && folderNode.gXBce() != Guid.Empty)
+                            {
+                                this.pv.ExportFolderNode(folderNode, this.pv.hh, ref nodeName, ref nodeUrl, fileName);
+                            }
+                            else
+                            {
+                                this.pv.ExportListNode(this.pv.ppyWz, this.pv.hh, ref nodeName, ref nodeUrl, fileName);
+                            }
+
+                        }
+                    }
+                    catch (Exception ex)
+                    {
+                        LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText036(), ex.Message);
+                    }
+                    finally
+                    {
+                        this.pv.hh = savedDestination;
+                    }
+                }
+            }
+        }
+
+        internal partial class ExportStateTracker : ISearchResultExporter
+        {
+
+            internal ExportStateTracker(ListExporter exporter)
+            {
+                this.U9QmoZ = string.Empty;
+                this.pw = exporter;
+            }
+        }
+
+        internal partial class FileNameResolver : IArchiveWriter
+        {
+
+            /// <summary>
+            /// Builds a name from the AlternateFileName template. It returns an empty string when
+            /// no template is set, and whatever had been built so far if an exception is thrown,
+            /// which is logged.
+            /// </summary>
+            public string GetTagName(__n9571a7e38acef1757c493517.DocumentRecord sourceFileInstance, __n9571a7e38acef1757c493517.ExportFileVersion fileVersion, string fileName, string versionFolderName)
+            {
+                string tagName = string.Empty;
+
+                try
+                {
+                    if (!string.IsNullOrEmpty(owner.he.FileOptions.AlternateFileName))
+                    {
+                        tagName = owner.he.FileOptions.AlternateFileName;
+                        tagName = tagName.Replace(StringTable.ReadText063(), sourceFileInstance.xmaZdZ().BYp5WZ());
+                        tagName = tagName.Replace(StringTable.ReadStringAt2212Len22(), System.DateTime.Now.ToString(StringTable.ReadStringAt14974Len30()));
+                        tagName = tagName.Replace(StringTable.ReadStringAt1098Len20(), owner.he.PF7lmZ());
+                        tagName = tagName.Replace(StringTable.ReadStringAt11708Len26(), sourceFileInstance.__n0fc594b1c5bd7c30c6eac959().ToString(StringTable.ReadStringAt14974Len30()));
+                        tagName = tagName.Replace(StringTable.ReadStringAt6Len28(), sourceFileInstance.__nd0fc033fe0615cbd05cb88c8().ToString(StringTable.ReadStringAt14974Len30()));
+                        tagName = tagName.Replace(StringTable.ReadStringAt6276Len12(), Guid.NewGuid().ToString(StringTable.қ()));
+
+                        tagName = tagName.Replace(StringTable.ReadText064(), owner.FormatOwnerName(sourceFileInstance.nQbPw()));
+                        tagName = tagName.Replace(StringTable.ReadText065(), owner.FormatOwnerName(sourceFileInstance.__n8656618e6938e81df7f94dcc()));
+
+                        tagName = tagName.Replace(StringTable.ReadText066(), sourceFileInstance.__n75d6f53eed260574c386292f().ToString());
+                        tagName = tagName.Replace(StringTable.ReadText067(), sourceFileInstance.__n4c7869d08b6753c8fb8f4e0c().ToString());
+                        tagName = tagName.Replace(StringTable.ReadStringAt10778Len20(), System.IO.Path.GetFileNameWithoutExtension(fileName));
+
+                        // The version token comes from fileVersion when one is given, and from the
+                        // source file otherwise.
+                        if (fileVersion == null)
+                            tagName = tagName.Replace(StringTable.ReadStringAt2238Len30(), sourceFileInstance.__nb51a80b70327edd44be69cbd().ToString());
+                        else
+                            tagName = tagName.Replace(StringTable.ReadStringAt2238Len30(), fileVersion.__n75d6f53eed260574c386292f().ToString());
+
+                        string folderPath;
+                        // The folder token becomes the last segment of the file's directory path.
+                        if (tagName.Contains(StringTable.ReadText068()))
+                        {
+                            folderPath = System.IO.Path.GetDirectoryName(sourceFileInstance.__na125081a0ea7a5c88b26f709());
+                            tagName = tagName.Replace(StringTable.ReadText068(), folderPath.Substring(folderPath.LastIndexOf(StringTable.π()) + 1));
+                        }
+
+
+                        string partName = string.Empty;
+                        Uri candidateUri;
+
+                        // Counter token: it is first swapped for an intermediate marker. Values 1,
+                        // 2, 3 and so on are then tried until no part with that name exists in the
+                        // package. For example, if the part for 1 already exists, the name built
+                        // with 2 is returned.
+                        if (tagName.Contains(StringTable.ReadStringAt44562Len14()))
+                        {
+                            string extension = "";
+
+                            // The extension is taken from the version when one is given and has
+                            // the checked field, and from the source file otherwise. A matching
+                            // field value selects the name stored in the second field instead of
+                            // the file name.
+                            if (fileVersion != null && fileVersion.zer9I().TqrxlZ()[StringTable.ReadStringAt5800Len22()] != null)
+                            {
+                                if (fileVersion.zer9I().TqrxlZ()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
+                                    extension = System.IO.Path.GetExtension(fileVersion.zer9I().TqrxlZ()[StringTable.ReadText070()].ToString());
+                                else
+                                    extension = System.IO.Path.GetExtension(fileVersion.zer9I().RpBinZ());
+                            }
+
+                            else if (sourceFileInstance.TqrxlZ()[StringTable.ReadStringAt5800Len22()] != null && sourceFileInstance.TqrxlZ()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
+                                extension = System.IO.Path.GetExtension(sourceFileInstance.TqrxlZ()[StringTable.ReadText070()].ToString());
+                            else
+                                extension = System.IO.Path.GetExtension(sourceFileInstance.RpBinZ());
+
+                            int counter = 1;
+
+
+                            tagName = tagName.Replace(StringTable.ReadStringAt44562Len14(), StringTable.ReadText001());
+                            string candidateName = tagName.Replace(StringTable.ReadText001(), counter.ToString());
+
+                            if (string.IsNullOrEmpty(versionFolderName))
+                                partName = candidateName + extension;
+                            else
+                                partName = System.IO.Path.Combine(versionFolderName, candidateName + extension);
+
+                            candidateUri = System.IO.Packaging.PackUriHelper.CreatePartUri(new Uri(StringTable.π() + partName, UriKind.Relative));
+                            while (package.PartExists(candidateUri))
+                            {
+                                counter++;
+
+                                candidateName = tagName.Replace(StringTable.ReadText001(), counter.ToString());
+                                if (string.IsNullOrEmpty(versionFolderName))
+                                    partName = candidateName + extension;
+                                else
+                                    partName = System.IO.Path.Combine(versionFolderName, candidateName + extension);
+                                candidateUri = System.IO.Packaging.PackUriHelper.CreatePartUri(new Uri(StringTable.π() + partName, UriKind.Relative));
+                            }
+
+                            // Only the candidate name is returned. The extension and the version
+                            // folder are used just for the existence check.
+                            tagName = candidateName;
+                        }
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText071(), StringTable.ReadText072(), ex.Message);
+                }
+                return tagName;
+            }
+
+            private string ResolveDefaultName(string fileName)
+            {
+                string defaultName = StringTable.ReadText062();
+                return defaultName;
+            }
+        }
+
+        private partial class FolderRequestPayload : IListItemExportHandler
+        {
+            public FolderRequestPayload()
+            {
+                this.bIbmf = string.Empty;
+                this.pl = 0;
+            }
+
+            /// <summary>
+            /// Wraps the input in a root element so a fragment with several top-level elements can
+            /// be parsed. It returns the first child of the first element whose name matches,
+            /// ignoring case. It returns null for empty input, when nothing matches, or when
+            /// parsing fails.
+            /// </summary>
+            private System.Xml.XmlNode ExtractTransformBody(string inVar)
+            {
+                System.Xml.XmlNode node = null;
+
+                try
+                {
+                    if (!string.IsNullOrEmpty(inVar))
+                    {
+                        System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+                        doc.LoadXml(StringTable.ReadText051() + inVar + StringTable.ReadText052());
+
+                        IEnumerable<System.Xml.XmlNode> nodes = doc.FirstChild.ChildNodes.Cast<System.Xml.XmlNode>().Where(element => element.Name.Equals(StringTable.ReadText037(), System.StringComparison.InvariantCultureIgnoreCase));
+                        if (nodes.Count() > 0)
+                        {
+                            System.Xml.XmlNode sem = nodes.FirstOrDefault();
+                            if (sem != null)
+                                node = sem.FirstChild;
+                        }
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
+                }
+                return node;
+            }
+
+            /// <summary>
+            /// Combines the bodies of two fragments under a new element, with the first argument's
+            /// body first. If either body is missing, or an error occurs, beforeReplaceRulesString
+            /// is returned unchanged.
+            /// </summary>
+            private string MergeXmlFragments(string afterReplaceRulesString, string beforeReplaceRulesString)
+            {
+                System.Xml.XmlNode sourceTransformationBodyNode = null;
+                System.Xml.XmlNode destinationTransformationBodyNode = null;
+
+                try
+                {
+                    sourceTransformationBodyNode = ExtractTransformBody(afterReplaceRulesString);
+                    if (sourceTransformationBodyNode != null)
+                        destinationTransformationBodyNode = ExtractTransformBody(beforeReplaceRulesString);
+
+                    if (destinationTransformationBodyNode != null)
+                    {
+                        System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+                        System.Xml.XmlElement transformNode = doc.CreateElement(StringTable.ReadText037());
+                        System.Xml.XmlElement transformationBodyNode = doc.CreateElement(StringTable.ReadText049());
+
+                        // ImportNode is required because the nodes belong to other XmlDocument
+                        // instances and cannot be appended directly.
+                        System.Xml.XmlNode sourceTransformationBodyNodeTemp = doc.ImportNode(sourceTransformationBodyNode, true);
+                        System.Xml.XmlNode destinationTransformationBodyNodeTemp = doc.ImportNode(destinationTransformationBodyNode, true);
+
+                        doc.AppendChild(transformNode);
+                        transformNode.AppendChild(transformationBodyNode);
+                        transformationBodyNode.AppendChild(sourceTransformationBodyNodeTemp);
+                        transformationBodyNode.AppendChild(destinationTransformationBodyNodeTemp);
+
+                        return transformNode.OuterXml;
+                    }
+                    else
+                        return beforeReplaceRulesString;
+                }
+                catch (System.Exception ex)
+                {
+                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
+                }
+
+                return beforeReplaceRulesString;
+            }
+
+            public Pelvera.SPListX.Exporting.ProcessManagement.ListItemExportHandlerType HandlerType
+            {
+                get { return Pelvera.SPListX.Exporting.ProcessManagement.ListItemExportHandlerType.Item; }
+            }
+            /// <summary>
+            /// type:Item
+            /// </summary>
+            public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            {
+                this.pk = runnerCore;
+                this.drDtpZ = sourceList;
+                this.ppyWz = this.drDtpZ.KsvQaZ();
+                this.pj = destinationUrl;
+                this.PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
+
+                if (view != null)
+                {
+                    this.yfvVX = view;
+                    this.NR0vx = view.__n75d6f53eed260574c386292f();
+                }
+
+                // The filter text is captured once, at prepare time, so later changes to clImz do
+                // not affect this handler.
+                this.bIbmf = this.pk.clImz;
+            }
+
+            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query)
+            {
+                // The value is checked against 2 to choose between two ways of building the query.
+                // In the branch for values below 2, only the filter text is used, without the view
+                // fields.
+                if (this.ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >=2)
+                {
+                    if (this.NR0vx.Equals(Guid.Empty))
+                    {
+                        if (string.IsNullOrEmpty(this.bIbmf))
+                            query.iNo03Z(StringTable.ReadText045());
+                        else
+                            query.iNo03Z(StringTable.ReadText045() + this.bIbmf);
+                    }
+                    else
+                    {
+                        if (string.IsNullOrEmpty(this.bIbmf))
+                        {
+                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            query.iNo03Z(StringTable.ReadText045() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+                }
+                else
+                {
+                    if (this.NR0vx.Equals(Guid.Empty))
+                    {
+                        if (string.IsNullOrEmpty(this.bIbmf))
+                        {
+                            // With no view and no filter, the query depends on which of the two
+                            // fields the list has. The first is checked first, and if neither
+                            // exists the query is empty.
+                            if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+                                query.iNo03Z(StringTable.ReadText061());
+                            else if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
+                                query.iNo03Z(StringTable.ReadText048());
+                            else
+                                query.iNo03Z(string.Empty);
+                        }
+                        else
+                            query.iNo03Z(this.bIbmf);
+                    }
+                    else
+                    {
+                        if (string.IsNullOrEmpty(this.bIbmf))
+                        {
+                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            query.iNo03Z(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+                }
+                return query;
+
+            }
+
+            /// <summary>
+            /// Skips the item when the flag on the result is set.
+            /// </summary>
+            public void Export(ExportModel.ExportItemResult itemResult)
+            {
+                if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                    return;
+                bool succeeded = true;
+                try
+                {
+                    succeeded = true;
+
+                    // Runs only for the first item this instance handles, because pl is
+                    // incremented here. boo is given the value of pl before the increment, which
+                    // is 0.
+                    if (this.pl == 0)
+                    {
+                        this.pk.boo = 0;
+                        this.pk.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
+                        this.pk.boo = this.pl++;
+                    }
+
+                    // Once exporting is no longer allowed, a stop request is sent and the item is
+                    // skipped.
+                    if (!this.pk.CanExport)
+                    {
+                        this.pk.ppyWz.RequestManager.ZYKeJ(RequestType.StopProcess);
+                        return;
+                    }
+
+                    if (itemResult.__n51b0e44f0f36780eba9f2d55())
+                        return;
+
+                    System.IO.Path.Combine(this.pj, itemResult.Vr9RTZ());
+
+                    __n9571a7e38acef1757c493517.ExportItem csomItem = null;
+                    try
+                    {
+                        // For values below 2 the item is looked up by one value. Otherwise it is
+                        // built from the fields of the result. Int32.Parse throws on text that is
+                        // not a number, and that failure is recorded as status -11.
+                        if (this.drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        {
+                            csomItem = this.drDtpZ.__nb6187859d86067ddf0365e9c(itemResult.yOvfbZ());
+                        }
+                        else
+                        {
+                            csomItem = this.pk.drDtpZ.__nfa66ca5b2f4facc246ff30ee(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5(), Int32.Parse(itemResult.zlo9I(), System.Globalization.CultureInfo.InvariantCulture));
+                        }
+
+                        if (csomItem != null)
+                        {
+                            this.pk.ExportItemToFolder(this.pj, itemResult.Vr9RTZ(), 1, csomItem, false, this.NR0vx);
+                        }
+                        else
+                            LogProvider.eWkNW().WriteToLog(StringTable.ReadText055(), StringTable.ReadText056(), StringTable.ReadText057());
+                    }
+                    catch (Exception ex)
+                    {
+                        succeeded = false;
+                        this.pk.bWxRE = -11;
+                        this.pk.du = StringTable.ReadText058();
+                        this.pk.xmw2z = ex.Message;
+                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), ex.Message);
+                    }
+                    finally
+                    {
+                        // The item is disposed whether or not the export succeeded. jt runs only
+                        // after a failure.
+                        if (csomItem != null)
+                        {
+                            csomItem.Dispose();
+                            csomItem = null;
+                        }
+
+                        if (!succeeded)
+                            this.pk.jt();
+                    }
+
+                    // Progress is logged once every 100 counts.
+                    if (this.pk.VQ4KzZ % 100 == 0)
+                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText056(), StringTable.ReadText059() + this.pk.VQ4KzZ);
+
+                }
+                catch (Exception ex)
+                {
+                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText060(), ex.Message);
+                }
+                
+            }
+
+            /// <summary>
+            /// Same name test as the lambda in ExtractTransformBody.
+            /// </summary>
+            private static bool MatchesElementName(System.Xml.XmlNode element)
+            {
+                return element.Name.Equals(StringTable.ReadText037(), System.StringComparison.InvariantCultureIgnoreCase);
+            }
+
+        }
+
+        private partial class FolderExportHandler : IListItemExportHandler
+        {
+            public FolderExportHandler()
+            {
+                this.bIbmf = string.Empty;
+                this.pr = 0;
+            }
+            private System.Xml.XmlNode ExtractTransformBody(string inVar)
+            {
+                System.Xml.XmlNode node = null;
+
+                try
+                {
+                    if (!string.IsNullOrEmpty(inVar))
+                    {
+                        System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+                        doc.LoadXml(StringTable.ReadText051() + inVar + StringTable.ReadText052());
+
+                        IEnumerable<System.Xml.XmlNode> nodes = doc.FirstChild.ChildNodes.Cast<System.Xml.XmlNode>().Where(element => element.Name.Equals(StringTable.ReadText037(), System.StringComparison.InvariantCultureIgnoreCase));
+                        if (nodes.Count() > 0)
+                        {
+                            System.Xml.XmlNode sem = nodes.FirstOrDefault();
+                            if (sem != null)
+                                node = sem.FirstChild;
+                        }
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText053(), StringTable.ReadText054(), new object[] { inVar, ex.Message });
+                }
+
+                return node;
+            }
+
+            private string MergeXmlFragments(string afterReplaceRulesString, string beforeReplaceRulesString)
+            {
+                System.Xml.XmlNode sourceTransformationBodyNode = null;
+                System.Xml.XmlNode destinationTransformationBodyNode = null;
+                try
+                {
+                    sourceTransformationBodyNode = ExtractTransformBody(afterReplaceRulesString);
+                    if (sourceTransformationBodyNode != null)
+                        destinationTransformationBodyNode = ExtractTransformBody(beforeReplaceRulesString);
+
+                    if (destinationTransformationBodyNode != null)
+                    {
+                        System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+                        System.Xml.XmlElement transformNode = doc.CreateElement(StringTable.ReadText037());
+                        System.Xml.XmlElement transformationBodyNode = doc.CreateElement(StringTable.ReadText049());
+
+                        System.Xml.XmlNode sourceTransformationBodyNodeTemp = doc.ImportNode(sourceTransformationBodyNode, true);
+                        System.Xml.XmlNode destinationTransformationBodyNodeTemp = doc.ImportNode(destinationTransformationBodyNode, true);
+
+                        doc.AppendChild(transformNode);
+                        transformNode.AppendChild(transformationBodyNode);
+                        transformationBodyNode.AppendChild(sourceTransformationBodyNodeTemp);
+                        transformationBodyNode.AppendChild(destinationTransformationBodyNodeTemp);
+
+                        return transformNode.OuterXml;
+                    }
+                    else
+                        return beforeReplaceRulesString;
+                }
+                catch (System.Exception ex)
+                {
+                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText050(), ex.Message);
+                }
+
+                return beforeReplaceRulesString;
+            }
+
+            public Pelvera.SPListX.Exporting.ProcessManagement.ListItemExportHandlerType HandlerType
+            {
+                get { return Pelvera.SPListX.Exporting.ProcessManagement.ListItemExportHandlerType.Folder; }
+            }
+
+            /// <summary>
+            /// type:Folder
+            /// </summary>
+            public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+            {
+                this.pq = runnerCore;
+                this.po = sourceList.__na125081a0ea7a5c88b26f709();
+                this.pp = destinationUrl;
+                this.PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
+                this.QhSTl = parentENodePath;
+
+                this.ppyWz = this.pq.ppyWz;
+                this.drDtpZ = this.pq.drDtpZ;
+
+                if (view != null)
+                {
+                    this.NR0vx = view.__n75d6f53eed260574c386292f();
+                    this.yfvVX = view;
+                }
+                this.bIbmf = this.pq.clImz;
+            }
+
+            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query)
+            {
+                if (this.ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
+                {
+                    if (this.NR0vx.Equals(Guid.Empty))
+                    {
+                        if (string.IsNullOrEmpty(this.bIbmf))
+                            query.iNo03Z(StringTable.ReadText045());
+                        else
+                            query.iNo03Z(StringTable.ReadText046() + this.bIbmf);
+                    }
+                    else
+                    {
+                        if (string.IsNullOrEmpty(this.bIbmf))
+                        {
+                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            query.iNo03Z(StringTable.ReadText046() + this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+                }
+                else
+                {
+                    if (this.NR0vx.Equals(Guid.Empty))
+                    {
+                        if (string.IsNullOrEmpty(this.bIbmf))
+                        {
+                            if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+                                query.iNo03Z(StringTable.ReadText047());
+                            else if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
+                                query.iNo03Z(StringTable.ReadText048());
+                            else
+                                query.iNo03Z(string.Empty);
+                        }
+                        else
+                            query.iNo03Z(this.bIbmf);
+                    }
+                    else
+                    {
+                        if (string.IsNullOrEmpty(this.bIbmf))
+                        {
+                            query.iNo03Z(this.yfvVX.iNqwMZ().iNqwMZ());
+                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            query.iNo03Z(this.MergeXmlFragments(this.yfvVX.iNqwMZ().iNqwMZ(), this.bIbmf));
+                            query.__nd0dc69db8dcfebf47986b5ae(this.yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+                }
+                return query;
+
+            }
+
+            /// <summary>
+            /// Folder counterpart of the item handler. It sends a cancel request instead of a stop
+            /// request when exporting is no longer allowed.
+            /// </summary>
+            public void Export(ExportModel.ExportItemResult itemResult)
+            {
+                bool succeeded = true;
+                __n9571a7e38acef1757c493517.ExportItemInfo csomItem = null;
+                try
+                {
+                    succeeded = true;
+
+                    if (this.pr == 0)
+                    {
+                        this.pq.boo = 0;
+                        this.pq.bon = ((ExportModel.__nac89c6f4c3baaaebcfa10cd7)(itemResult)).__nf39aa3e85a3b7f8f08a00fcd();
+                        this.pq.boo = this.pr++;
+                    }
+
+                    if (!this.pq.CanExport)
+                    {
+                        this.pq.ppyWz.RequestManager.ZYKeJ(RequestType.CancelProcess);
+                        return;
+                    }
+
+
+                    if (!itemResult.__n51b0e44f0f36780eba9f2d55())
+                        return;
+
+                    System.IO.Path.Combine(this.pp, itemResult.Vr9RTZ());
+
+                    csomItem = null;
+
+                    try
+                    {
+                        if (this.drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        {
+                            csomItem = this.drDtpZ.Ifpm9(itemResult.yOvfbZ());
+                        }
+                        else
+                        {
+                            csomItem = this.drDtpZ.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
+                        }
+
+                        // Only items that pass the check are counted in GfrrfZ and exported. Any
+                        // other result is logged.
+                        if (csomItem != null && csomItem.__ncaf97de34d89f8a7e0b0c006())
+                        {
+                            this.pq.GfrrfZ++;
+
+                            ExportSettingsModel.ProgressTracker.__n7c6805c69d6f2747d1d935f8();
+                            ExportSettingsModel.ProgressTracker.__n65f00f7251479e7f22027be3(this.pq.cg, this.pq.ZLQ3L, this.pq.he.__n48427b9fcbd9ec5c6fe2d22f());
+                            ExportSettingsModel.ProgressTracker.__nae8954d00b42c4f72eb3491d();
+
+                            // The batch label takes the parent path and a per-instance sequence
+                            // number, starting at 1.
+                            string folderExportBatch = string.Format(StringTable.ReadText038(), this.QhSTl, ++this.ps);
+
+                            // When ExportListItem returns false, boo is incremented and Lrplb is
+                            // run.
+                            if (!this.pq.ExportListItem(itemResult.__n8de5f258ea26856270be522a(), this.pp, this.pq.he.FolderOptions.ImportWithFolderStructure, 1, csomItem, yfvVX, new ListExporter.ExportItemInfo(folderExportBatch)))
+                            {
+                                this.pq.boo += 1;
+                                this.pq.Lrplb();
+                            }
+                        }
+                        else
+                            LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), StringTable.ReadText041());
+                    }
+                    catch (Exception ex)
+                    {
+                        succeeded = false;
+                        this.pq.bWxRE = -11;
+                        this.pq.du = StringTable.ReadText042();
+                        this.pq.xmw2z = ex.Message;
+                        LogProvider.eWkNW().WriteToLog(StringTable.ReadText039(), StringTable.ReadText040(), ex.Message);
+                    }
+                    finally
+                    {
+                        if (csomItem != null)
+                        {
+                            csomItem.Dispose();
+                            csomItem = null;
+                        }
+
+                        if (!succeeded)
+                            this.pq.jt();
+                    }
+                }
+                catch (Exception ex)
+                {
+                    LogProvider.eWkNW().WriteToLog(StringTable.ReadText043(), StringTable.ReadText044(), ex.Message);
+                }
+                
+            }
+
+            private static bool MatchesElementName(System.Xml.XmlNode element)
+            {
+                return element.Name.Equals(StringTable.ReadText037(), System.StringComparison.InvariantCultureIgnoreCase);
+            }
+
+        }
+    }
+}

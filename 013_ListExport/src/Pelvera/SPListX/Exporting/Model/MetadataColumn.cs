@@ -1,0 +1,34 @@
+namespace Pelvera.SPListX.Exporting.Model
+{
+    using System;
+    using System.Xml.Serialization;
+
+    [Serializable]
+    [XmlType("MetadataColumn", Namespace = "http://schemas.pelvera.com/SPListX/ViewColumn")]
+    public class MetadataColumn
+    {
+        [XmlAttribute]
+        public string Name = "";
+
+        [XmlAttribute]
+        public string Type = "";
+
+        public MetadataColumn()
+        {
+            this.Name = "";
+            this.Type = "";
+        }
+
+        /// <summary>
+        /// Copies name and type from a column definition; a null column throws.
+        /// </summary>
+        public MetadataColumn(__n9571a7e38acef1757c493517.ColumnDefinition column)
+        {
+            this.Name = "";
+            this.Type = "";
+
+            this.Name = column.BYp5WZ();
+            this.Type = column.__nb0abfb095c5eae6afe17cf63();
+        }
+    }
+}

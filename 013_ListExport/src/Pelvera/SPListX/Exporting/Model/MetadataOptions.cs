@@ -1,0 +1,234 @@
+using System;
+
+
+using System.Xml.Serialization;
+
+using System.Collections.Generic;
+
+
+
+using System.Windows.Forms;
+
+
+
+namespace Pelvera.SPListX.Exporting.Model
+
+{
+    /// <summary>
+    /// Serialized as XML attributes under this namespace, so renaming a field or changing the
+    /// namespace stops saved settings from loading.
+    /// </summary>
+    [XmlTypeAttribute("MetadataOptions", Namespace = "http://schemas.pelvera.com/SPListX/metadatasettings/")]
+
+    public class MetadataOptions
+
+    {
+
+        [XmlAttributeAttribute]
+
+        public int Metadata_ID = 0;
+
+
+
+        [XmlAttributeAttribute]
+
+        public bool AppendMetadataFile = false;
+
+
+
+        [XmlAttributeAttribute]
+
+        public bool ExportFieldDefinitionXmlFile = false;
+
+
+
+        [XmlAttributeAttribute]
+
+        public bool UseListPathForMetadata = false;
+
+
+
+        [XmlAttributeAttribute]
+
+        public bool LateMetadateFileCreation = false;
+
+
+
+        [XmlAttributeAttribute]
+
+        public bool CreateMetadataForEachFile = false;
+
+
+
+        /// <summary>
+        /// Stored by enum name, so renaming a member breaks files that already hold the old name.
+        /// </summary>
+        [XmlAttributeAttribute]
+
+        public ExportMetadataType MetadataType = ExportMetadataType.Column;
+
+
+
+        /// <summary>
+        /// The list is written as a SharePointColumns element with one SharePointColumn child per
+        /// entry; an empty list still gives an empty element.
+        /// </summary>
+        [XmlArrayAttribute("SharePointColumns")]
+
+        [XmlArrayItemAttribute("SharePointColumn")]
+
+        public List<String> MetadataColumns = new List<string>();
+
+
+
+        [XmlAttributeAttribute]
+
+        public String MetadataFileExportPath = "";
+
+
+
+        [XmlAttributeAttribute]
+
+        public String MetadataFileName = "";
+
+
+
+        [XmlAttributeAttribute]
+
+        public bool OverwriteMetadataFile = true;
+
+
+
+        [XmlAttributeAttribute]
+
+        public MetadataFileNameConventions MetadataFileNameMaskSelection = MetadataFileNameConventions.UseFileNameMask;
+
+
+
+        [XmlAttributeAttribute]
+
+        public String MetadataFileNameMask = "";
+
+
+
+        [XmlAttributeAttribute]
+
+        public bool UseDifferentPathForMetadata = true;
+
+
+
+        [XmlAttributeAttribute]
+
+        public MetadataFileType MetadataFileFormat = MetadataFileType.XLSX;
+
+
+
+        [XmlAttributeAttribute]
+
+        public ExportMetadataColumnsOptions ExportMetadataColumns = ExportMetadataColumnsOptions.ExportAllUserDefined;
+
+
+
+        [XmlAttributeAttribute]
+
+        public bool CreateMetadataFile = true;
+
+
+
+        [XmlAttributeAttribute]
+
+        public bool CreateUnavailableFolder = true;
+
+
+
+        /// <summary>
+        /// The item attribute sets no name, so each entry is written under the type's own element
+        /// name.
+        /// </summary>
+        [XmlArrayItemAttribute]
+
+        public List<MetadataFormats> MetadataCustomFormats = new List<MetadataFormats>();
+
+
+
+        public enum ExportMetadataType
+
+        {
+
+            Column,
+
+            View
+
+        }
+
+
+
+        public enum ExportMetadataColumnsOptions
+
+        {
+
+            DoNotExport,
+
+            ExportAll,
+
+            ExportAllUserDefined,
+
+            ExportSelected
+
+        }
+
+
+
+        /// <summary>
+        /// XLSX and XLS share the value 3, so they cannot be told apart once loaded, and a saved
+        /// value may come back under either name.
+        /// </summary>
+        public enum MetadataFileType
+
+        {
+
+            CSV = 1,
+
+            MDB = 2,
+
+            XLSX = 3,
+
+            XLS = 3,
+
+            XML = 4,
+
+            XMLDTD = 5
+
+        }
+
+
+
+        /// <summary>
+        /// Numbering starts at 1, so a default of zero matches no member; fields of this type need
+        /// an explicit initial value.
+        /// </summary>
+        public enum MetadataFileNameConventions
+
+        {
+
+            Libraryname = 1,
+
+            Site_Libraryname = 2,
+
+            Libraryname_Timestamp = 3,
+
+            Site_Libraryname_Timestamp = 4,
+
+            AbsolutePath = 5,
+
+            AbsolutePath_Timestamp = 6,
+
+            UseFileNameMask = 7,
+
+            UseFileNameMaskWithView = 8,
+
+        }
+
+    }
+
+}

@@ -1,0 +1,38 @@
+using System;
+using Diagnostics2;
+using Pelvera.SPListX.Exporting.Model;
+
+namespace App.Resources
+{
+    /// <summary>
+    /// Treats the raw value as an index into the field's choices and returns that choice in
+    /// converted form.
+    /// </summary>
+    internal class IndexedItemMetadata : MetadataResolver
+    {
+        internal IndexedItemMetadata(ExportApi.ExportContext2 context, string value, Guid taskId) : base(context, value, taskId) { }
+
+        internal override string ResolveWithFormat(MetadataFormats customFormat)
+        {
+            return DefaultValue;
+        }
+
+        protected override string GetDefaultMetadataValue()
+        {
+            try
+            {
+                int index = 0;
+                // Text that does not parse gives index 0, the first choice. An index out of range
+                // throws, is logged, and the raw value is returned.
+                int.TryParse(DefaultValue, out index);
+
+                if (Field.__nc7f9c0771b0438e0da885fae().Count > 0 && Field.__nc7f9c0771b0438e0da885fae()[index] != null)
+                {
+                    return Converters.__n80dd726806ceb6238feabd1c.__n980cb59d964d9ae4a815a331(Field.__nc7f9c0771b0438e0da885fae()[index]);
+                }
+            }
+            catch (Exception ex) { DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(TaskId, Field.d6vDpZ(), StringTable.DecodeAt30648Len50(), new string[] { StringTable.DecodeAt356Len46(), ex.Message }); }
+            return DefaultValue;
+        }
+    }
+}

@@ -1,0 +1,18 @@
+using App.Sharepoint.Export;
+
+namespace ExportTasks
+{
+/// <summary>
+/// Holds the data for one export: its title, the SQLite writer and the target being exported.
+/// </summary>
+internal class ExportContext
+{
+internal string title;
+internal SqliteWriter info;
+internal ExportTarget definition;
+
+public ExportContext()
+{
+}
+}
+}

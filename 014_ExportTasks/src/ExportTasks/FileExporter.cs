@@ -1,0 +1,494 @@
+namespace ExportTasks
+{
+    internal sealed class FileExporter : ExportTaskBase
+    {
+        /// <summary>
+        /// The local target folder, built in PrepareAsync and used by ExecuteAsync. It is empty
+        /// until PrepareAsync has run.
+        /// </summary>
+        private string exportFolder;
+        
+        internal FileExporter
+        (
+            ExportApi.__nfeee63a2e7f39829b266b790 connection,
+            SharePointListExporter listExporter,
+            string destinationPath, 
+            ItemExporter6 itemExporter, 
+            ExportApi.IListItem listItem
+        ) : base(connection, listExporter, destinationPath, itemExporter, listItem)
+        {
+            this.exportFolder = string.Empty;
+        }
+        
+        protected override async System.Threading.Tasks.Task InitializeAsync()
+        {
+            // csg set to false disables this task. Every step then returns early without touching
+            // status or counters.
+            if(!this.ti.csg)
+            {
+                return;
+            }
+
+            try
+            {
+                this.CurrentItemName = this.tf.BYp5WZ();
+                System.Guid folderWebId = await this.tf.__nc5bca4f5df17723aecacc474();
+                this.LogGuid = folderWebId;
+            
+                // A missing name is normalised to empty and logged as a warning; it does not stop
+                // the export.
+                if(string.IsNullOrEmpty(this.CurrentItemName))
+                {
+                    this.CurrentItemName = string.Empty;
+                    Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteWarning
+                    (
+                        this.LogGuid, 
+                        App.Resources.StringTable.ReadText312(), 
+                        App.Resources.StringTable.ReadText332(), 
+                        new string[] { App.Resources.StringTable.ReadText333(), this.tf.__n75d6f53eed260574c386292f(), await this.tf.__n3a21fcf66279c01ec0056d00() }
+                    );
+                }
+                
+                // The status starts as success and is downgraded to -1 below if no file key can be
+                // derived from the folder URL.
+                this.ResultInfo.bWxRE = 1;
+                this.Destination = this.SourceKey;
+                string folderId = await this.tf.__n3a21fcf66279c01ec0056d00();
+                this.FileKey = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(folderId);
+                // An empty key is recorded as a failure and counted in HFGYp, but initialisation
+                // continues and the remaining fields are still filled.
+                if(string.IsNullOrEmpty(this.FileKey))
+                {
+                    this.ResultInfo.bWxRE = -1;
+                    this.RecordData.bWxRE = -1;
+                    System.Threading.Interlocked.Increment(ref this.ti.crz.HFGYp);
+                }
+                
+                System.Uri siteUri = new System.Uri(this.tf.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863());
+                string folderUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                this.SourceAddress = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(siteUri, folderUrl);
+                this.Author = ExportApi.__nfeee63a2e7f39829b266b790.__nefbfe295abb4f21f3c1d6fc4(this.tf.tiEAWZ()).ToString();
+                System.Threading.Interlocked.Increment(ref this.Settings.ActionRecordProperty.afo);
+                System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.VQ4KzZ);
+            }
+            catch(System.Exception exception)
+            {
+                this.ResultInfo.bWxRE = -1;
+                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.xmw2z = exception.Message;
+                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText332(), new string[] { exception.Message });
+            }
+        }
+        
+        protected override async System.Threading.Tasks.Task<bool> CanExportAsync()
+        {
+            if(!this.ti.csg)
+            {
+                return false;
+            }
+
+            // A missing URL marks the item as failed but does not stop the checks. The rules below
+            // still run, and true can still be returned.
+            if(string.IsNullOrEmpty(await this.tf.__n3a21fcf66279c01ec0056d00()))
+            {
+                this.ResultInfo.bWxRE = -1;
+                this.RecordData.bWxRE = -1;
+            }
+            
+            bool canExport = true;
+
+            try
+            {
+                // In folder-structure-only mode no file content is exported. The item is counted
+                // as skipped in both counters.
+                if(this.Settings.CurrentItem.agr.ImportFolderStructureOnly)
+                {
+                    this.ResultInfo.bWxRE = 0;
+                    this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
+                    System.Threading.Interlocked.Increment(ref this.ti.crz.rs);
+                    System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.xz);
+                    return false;
+                }
+                else if(this.Settings.CurrentItem.agr.ImportTopLevelOnly)
+                {
+                    string parentWeb = await this.tf.RpBinZ();
+                    // Removing the parent web prefix and any trailing '/' leaves a relative path.
+                    // Its comparison form depends on the item type below: folders compare a
+                    // decoded absolute URL against KSsPu, other items compare against the parent's
+                    // own path.
+                    string relativeWebUrl = (await this.tf.__n3a21fcf66279c01ec0056d00())?.Replace(parentWeb, string.Empty).TrimEnd(new char[] { '/' });
+                    if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
+                    {
+                        // The relative path is resolved against the site URL and URL-decoded, so
+                        // that escaped characters match the stored KSsPu value.
+                        relativeWebUrl = System.Web.HttpUtility.UrlDecode(new System.Uri(new System.Uri(this.tf.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863()), relativeWebUrl).AbsoluteUri);
+                        // Only the one selected top-level folder passes. Any other folder is
+                        // counted as skipped and is not exported.
+                        if (this.Settings.CurrentItem.KSsPu != relativeWebUrl)
+                        {
+                            this.ResultInfo.bWxRE = 0;
+                            this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
+                            System.Threading.Interlocked.Increment(ref this.ti.crz.rs);
+                            
+                            // Unlike the other skip branches, this one does not increment
+                            // ItemDataRecord.xz.
+                            return false;
+                        }
+                    }
+                    else
+                    {
+                        if((await this.tf.xmaZdZ().__n3a21fcf66279c01ec0056d00()) != relativeWebUrl)
+                        {
+                            this.ResultInfo.bWxRE = 0;
+                            this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
+                            System.Threading.Interlocked.Increment(ref this.ti.crz.rs);
+                            System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.xz);
+                            return false;
+                        }
+                    }
+                }
+
+                if (ExportTasks.SharePointListExporter.TaskSettings.FolderMetadataRules.Count > 0)
+                {
+                    string parentWeb = await this.tf.RpBinZ();
+                    string relativeWebUrl = (await this.tf.__n3a21fcf66279c01ec0056d00())?.Replace(parentWeb, string.Empty).TrimEnd(new char[] { '/' });
+                    // An item whose relative URL appears in ExtraColumnsList is excluded without
+                    // any status or counter change.
+                    if (this.Settings.ExtraColumnsList.Contains(relativeWebUrl))
+                    {
+                        return false;
+                    }
+                }
+                
+                if (ExportTasks.SharePointListExporter.TaskSettings.ItemMetadataRules.Count > 0 && ExportTasks.SharePointListExporter.TaskSettings.ItemRuleSettings.ApplyExportCondition)
+                {
+                    ItemMetadataRule itemRule = new ItemMetadataRule
+                    (
+                        this.tf, 
+                        this.StatisticsData, 
+                        this.ti, 
+                        this.Settings.RuleExporterProperty.KlmznZ
+                    );
+                    
+                    // The result is decided only when the rule matches. A matching item is
+                    // exported only if ExportRuleAsync also agrees; otherwise it is counted as
+                    // skipped. A non-matching item falls through to the default of true.
+                    if (await itemRule.EvaluateRuleAsync())
+                    {
+                        if (await itemRule.ExportRuleAsync())
+                        {
+                            return true;
+                        }
+                        this.ResultInfo.bWxRE = 0;
+                        this.ResultInfo.ahe = App.Resources.StringTable.ReadText330();
+                        this.RecordData.bWxRE = 0;
+                        
+                        System.Threading.Interlocked.Increment(ref this.ti.crz.rs);
+                        System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.xz);
+                        
+                        return false;
+                    }
+                }
+            }
+            catch(System.Exception exception)
+            {
+                this.ResultInfo.bWxRE = -1;
+                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.xmw2z = exception.Message;
+                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
+            }
+            return canExport;
+        }
+
+        protected override async System.Threading.Tasks.Task ExportItemAsync()
+        {
+            try
+            {
+                ExportApi.ExportHooks.Wziv9Z();
+                
+                System.Collections.Generic.IList<ExportApi.__n789f1b275dc53330be0a46bc> versions = await this.tf.SLiTX();
+                // The file type is Binary when any versions exist and Ascii when there are none.
+                // HasChanges is then derived from this type.
+                this.y0wycZ = versions.Count > 0 ? SharePointListExporter.FileType.Binary : SharePointListExporter.FileType.Ascii;
+                
+                // When the version check declines, the item is only marked as not a first export;
+                // nothing is prepared or counted.
+                if(this.ShouldExportVersion())
+                {
+                    this.UpdateVersionCache();
+                    this.HasChanges = (this.y0wycZ == SharePointListExporter.FileType.Ascii);
+                    // Folders and attachments are prepared only when Content is included in the
+                    // export type.
+                    if (this.Settings.ExportType.HasFlag(ItemExporter6.ItemExportType.Content))
+                    {
+                        await PrepareAsync();
+                    }
+                    
+                    System.Threading.Interlocked.Increment(ref this.ti.crz.rq);
+                    System.Threading.Interlocked.Increment(ref this.ti.crz.rm);
+                    this.ResultInfo.ahe = App.Resources.StringTable.ReadText279();
+                }
+                else
+                {
+                    this.IsFirstExport = false;
+                }
+            }
+            catch(System.Exception exception)
+            {
+                this.ResultInfo.bWxRE = -1;
+                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.xmw2z = exception.Message;
+                
+                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText328(), new string[] { exception.Message });
+            }
+        }
+        
+        protected override async System.Threading.Tasks.Task PrepareAsync()
+        {
+            if(!this.ti.csg)
+            {
+                return;
+            }
+            
+            try
+            {
+                // The verbose log lines are wrapped in lambdas, so their strings are only built if
+                // the logger chooses to run them.
+                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                (
+                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    (
+                        System.Guid.Empty, 
+                        App.Resources.StringTable.ReadText312(), 
+                        App.Resources.StringTable.ReadText002(), 
+                        new string[] { App.Resources.StringTable.ReadText318() }
+                    )
+                );
+
+                string rootWeb = await this.tf.__n3a21fcf66279c01ec0056d00();
+                string parentWeb = await this.tf.xmaZdZ().__n3a21fcf66279c01ec0056d00();
+                
+                // Both URLs are required because the folder path is derived from their difference.
+                // A blank one fails the item before any directory is created.
+                if(string.IsNullOrWhiteSpace(rootWeb) || string.IsNullOrWhiteSpace(parentWeb))
+                {
+                    this.ResultInfo.bWxRE = -1;
+                    this.RecordData.bWxRE = -1;
+                    this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                    this.ResultInfo.xmw2z = App.Resources.StringTable.ReadText316();
+                    
+                    Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError
+                    (
+                        this.LogGuid, 
+                        App.Resources.StringTable.ReadText312(), 
+                        App.Resources.StringTable.ReadText002(), 
+                        new string[] { App.Resources.StringTable.ReadText316() }
+                    );
+                    return;
+                }
+            
+                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                (
+                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    (
+                        System.Guid.Empty, 
+                        App.Resources.StringTable.ReadText312(), 
+                        App.Resources.StringTable.ReadText002(), 
+                        new string[] { App.Resources.StringTable.ReadText326(), rootWeb ?? App.Resources.StringTable.ReadText320(), parentWeb ?? App.Resources.StringTable.ReadText327() }
+                    )
+                );
+
+                string webDirectory = string.Empty;
+                this.exportFolder = string.Empty;
+                string baseFolder = this.SourceKey;
+                // Everything after parentWeb's length, trimmed of slashes, is taken as the item's
+                // folder path under its parent. This assumes rootWeb starts with parentWeb; a
+                // shorter rootWeb makes Substring throw, which lands in the general catch below.
+                string relativeFolderUrl = rootWeb.Substring(parentWeb.Length).Trim(new char[] { '/' });
+                
+                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                (
+                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    (
+                        System.Guid.Empty, 
+                        App.Resources.StringTable.ReadText312(), 
+                        App.Resources.StringTable.ReadText002(), 
+                        new string[] { App.Resources.StringTable.ReadText324(), rootWeb ?? App.Resources.StringTable.ReadText320(), relativeFolderUrl ?? App.Resources.StringTable.ReadText325() }
+                    )
+                );
+                
+                if(relativeFolderUrl != "")
+                {
+                    if(relativeFolderUrl.Contains(App.Resources.StringTable.ә()))
+                    {
+                        // Only the part before the last separator is kept, so the final segment is
+                        // dropped and only the parent folders become the local directory.
+                        webDirectory = relativeFolderUrl.Substring(0, relativeFolderUrl.LastIndexOf(App.Resources.StringTable.ә()));
+                        webDirectory = webDirectory.Replace(App.Resources.StringTable.ә(), App.Resources.StringTable.д());
+
+                        // When none of the four folder options is set, the folder path just built
+                        // is discarded, so files land flat in the base folder unless the column
+                        // fallback below supplies a path.
+                        if
+                        (
+                            !this.Settings.CurrentItem.agr.ImportTopLevelOnly && 
+                            !this.Settings.CurrentItem.agr.ImportWithFolderStructure && 
+                            !this.Settings.CurrentItem.agr.ImportFolderStructureOnly &&
+                            !this.Settings.CurrentItem.agr.DoNotImportAnyContent
+                        )
+                        {
+                            webDirectory = string.Empty;
+                        }
+                    }
+                }
+                
+                // The folder path falls back to the value of the column named in ags, but only
+                // when no folder path was derived from the URL. The name is trimmed before the
+                // lookup.
+                if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.ags))
+                {
+                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), await this.tf.__naca6d4e37debfe7d592652fd());
+                }
+
+                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                (
+                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    (
+                        System.Guid.Empty, 
+                        App.Resources.StringTable.ReadText312(), 
+                        App.Resources.StringTable.ReadText002(), 
+                        new string[] { App.Resources.StringTable.ReadText322(), rootWeb ?? App.Resources.StringTable.ReadText320(), webDirectory ?? App.Resources.StringTable.ReadText323() }
+                    )
+                );
+                
+                // For a folder item with root-folder creation turned off, the path is rebuilt from
+                // the item's parent URL (rootWeb up to its last '/'), replacing whatever was
+                // chosen above.
+                if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
+                {
+                    if (!ExportTasks.SharePointListExporter.TaskSettings.FolderOptions.CreateRootFolder)
+                    {
+                        string parentFolder = rootWeb.Remove(rootWeb.LastIndexOf('/'));
+                        webDirectory = this.GetRelativeUrl(parentFolder);
+                    }
+                }
+                
+                // Plain items always go straight into the base folder, overriding every earlier
+                // choice of webDirectory.
+                if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Item)
+                {
+                    webDirectory = string.Empty;
+                }
+                
+                // An empty webDirectory means the base folder itself. Path.Combine is skipped
+                // there so no trailing separator is added.
+                this.exportFolder = string.IsNullOrEmpty(webDirectory)
+                    ? baseFolder
+                    : System.IO.Path.Combine(baseFolder, webDirectory);
+                
+                Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
+                (
+                    () => Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteLine
+                    (
+                        System.Guid.Empty, 
+                        App.Resources.StringTable.ReadText312(), 
+                        App.Resources.StringTable.ReadText002(), 
+                        new string[] { App.Resources.StringTable.ReadText319(), rootWeb ?? App.Resources.StringTable.ReadText320(), this.exportFolder ?? App.Resources.StringTable.ReadText321() }
+                    )
+                );
+
+                // The folders are created only when Y1Nn6Z() is true. The item folder must exist
+                // before the attachment subfolder is created under it. Destination is cleared
+                // otherwise so no stale path is reported.
+                if (this.tf.Y1Nn6Z())
+                {
+                    FileSystem.LongPathFile2.CreateDirectory(this.exportFolder);
+                    this.Settings.HasPendingWork = true;
+                    string folderName = this.ExportContext.GetAttachmentFolderName();
+                    // From here on exportFolder points at the attachment subfolder. ExecuteAsync
+                    // relies on this when it writes its downloads.
+                    this.exportFolder = System.IO.Path.Combine(this.exportFolder, folderName);
+                    FileSystem.LongPathFile2.CreateDirectory(this.exportFolder);
+                    this.Destination = this.exportFolder;
+                    await this.ExecuteAsync();
+                }
+                else
+                {
+                    this.Destination = string.Empty;
+                }
+            }
+            catch(System.UnauthorizedAccessException accessException)
+            {
+                this.ResultInfo.bWxRE = -1;
+                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.xmw2z = App.Resources.StringTable.ReadText273();
+                
+                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText317(), new string[] { accessException.Message });
+            }
+            catch(System.Exception exception)
+            {
+                this.ResultInfo.bWxRE = -1;
+                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.xmw2z = exception.Message;
+                
+                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText002(), new string[] { exception.Message });
+            }
+        }
+        
+        protected override async System.Threading.Tasks.Task ExecuteAsync()
+        {
+            try
+            {
+                if(!this.ti.csg)
+                {
+                    return;
+                }
+                
+                // With packaging enabled, a subfolder named after this session's GUID is created
+                // inside the attachment folder first.
+                if (ExportTasks.SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging)
+                {
+                    FileSystem.LongPathFile2.CreateDirectory(System.IO.Path.Combine(this.exportFolder, this.SessionGuid.ToString()));
+                }
+                
+                System.Collections.Generic.IList<ExportApi.__n83302287f30a7d48302e88c3> attachments = await this.tf.__nfc0d25438ea2676ecba47270();
+
+                // The expected-download counter is raised by the whole batch up front, before any
+                // download starts.
+                System.Threading.Interlocked.Add(ref this.ti.HvrGvZ.yk, attachments.Count);
+                
+                // Downloads run one after another. An exception in any one ends the loop, so the
+                // remaining attachments are not downloaded, and the item is marked failed.
+                foreach(ExportApi.__n83302287f30a7d48302e88c3 attachment in attachments)
+                {
+                    this.HasVersions = true;
+                    AttachmentDownloader downloader = new AttachmentDownloader(attachment, this.tf, this, this.exportFolder);
+                    await downloader.DownloadAsync();
+                }
+            }
+            catch (System.UnauthorizedAccessException accessException)
+            {
+                this.ResultInfo.bWxRE = -1;
+                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ahe = App.Resources.StringTable.ReadText272();
+                this.ResultInfo.xmw2z = App.Resources.StringTable.ReadText273();
+                
+                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText313(), new string[] { accessException.Message });
+            }
+            catch(System.Exception exception)
+            {
+                this.ResultInfo.bWxRE = -1;
+                this.RecordData.bWxRE = -1;
+                this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
+                this.ResultInfo.xmw2z = exception.Message;
+                
+                Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText315(), new string[] { exception.Message });
+            }
+        }
+    }
+}

@@ -1,0 +1,206 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Text;
+using System.Threading.Tasks;
+using System.Web;
+using System.Xml;
+using Pelvera.SPListX.Exporting.Model;
+using Pelvera.SPListX.Exporting.Model.MetadataOptions;
+using App.Resources;
+using Diagnostics2;
+namespace ExportTasks
+{
+	internal partial class MetadataExporter
+	{
+		internal MetadataExporter(SharePointListExporter exporter, ExportApi.ExportOptions options)
+		{
+			yd = exporter;
+			drDtpZ = options;
+		}
+		/// <summary>
+		/// Loading comes before writing, so the XML includes the rows added during the load.
+		/// </summary>
+		internal async Task ExportAsync()
+		{
+			await LoadMetadataAsync();
+			await WriteXmlAsync();
+		}
+		private async Task LoadMetadataAsync()
+		{
+			try
+			{
+				string str = await drDtpZ.__n3a21fcf66279c01ec0056d00();
+				Uri baseUri = new Uri(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863());
+				Uri uri = new Uri(baseUri, str);
+				// The decoded URL is the key for Rows.Find, so the encoded and decoded forms of
+				// one URL map to the same row.
+				string text3 = HttpUtility.UrlDecode(uri.AbsoluteUri);
+				IList<ExportApi.ExportContext2> list = await drDtpZ.__nec6e1c77fb34b500939e1aa0();
+				DataRow dataRow = yd.csb.Rows.Find(text3);
+				// Column, field and missing-field rows are added only the first time a URL is
+				// seen. Later runs refresh only the csb row, so detail rows are never duplicated.
+				if (dataRow == null)
+				{
+					yd.csb.Rows.Add(text3, drDtpZ.__n7b5f7f6f439c2f30bd56cdbf(), drDtpZ.__ne8c9393ff2519c6b3e0ef511(), drDtpZ.rlHaW(), drDtpZ.__n33654eb28ecc9a8592229a7c(), true, string.Empty, drDtpZ.__n44743630dc4ac83e8f128480(), drDtpZ.gZyGOZ());
+					// With None, no csc rows are added, but shqTH still gets a row for every
+					// field.
+					if (SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.None)
+					{
+						ExportMetadataColumnsOptions exportMetadataColumns = SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns;
+						switch (exportMetadataColumns)
+						{
+						// Any option not listed below exports every field.
+						default:
+							foreach (ExportApi.ExportContext2 item5 in list)
+							{
+								yd.csc.Rows.Add(text3, item5.ytPx1Z(), item5.__n78998f793778bde12540f073(), true);
+							}
+							break;
+						case ExportMetadataColumnsOptions.SelectedColumns:
+							// A field is kept if it is a selected name and passes the visibility
+							// check, or if its internal name equals ReadText299.
+							foreach (ExportApi.ExportContext2 item6 in from x in list
+							where SharePointListExporter.TaskSettings.Metadata.MetadataColumns.Contains(x.ytPx1Z()) && !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.d6vDpZ() == StringTable.ReadText299()
+							select x)
+							{
+								if (item6 is null)
+								{
+									yd.csc.Rows.Add(text3, item6.d6vDpZ(), StringTable.ReadText289(), false);
+								}
+								else
+								{
+									yd.csc.Rows.Add(text3, item6.ytPx1Z(), item6.__n78998f793778bde12540f073(), true);
+								}
+							}
+							break;
+						case ExportMetadataColumnsOptions.VisibleColumns:
+							// The visibility filter is applied, but the field matching ReadText299
+							// is always kept.
+							foreach (ExportApi.ExportContext2 item7 in from x in list
+							where !x.__nfe2e98b9a7ccf398a5cfc5b0() || x.d6vDpZ() == StringTable.ReadText299()
+							select x)
+							{
+								yd.csc.Rows.Add(text3, item7.ytPx1Z(), item7.__n78998f793778bde12540f073(), true);
+							}
+							break;
+						case ExportMetadataColumnsOptions.CustomColumns:
+							foreach (ExportApi.ExportContext2 item8 in list)
+							{
+								if (!item8.__n0d854899206c6f0fc274e1f1() && (!(item8.__n78998f793778bde12540f073() != StringTable.ReadText290()) || !item8.__n9b0c9453e3f0e04cee73e708()))
+								{
+									yd.csc.Rows.Add(text3, item8.ytPx1Z(), item8.__n78998f793778bde12540f073(), true);
+								}
+								else if (string.Equals(item8.d6vDpZ(), StringTable.ReadText291(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText292(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText293(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText003(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText006(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText294(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText295(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(item8.d6vDpZ(), StringTable.ReadText296(), StringComparison.InvariantCultureIgnoreCase))
+								{
+									yd.csc.Rows.Add(text3, item8.ytPx1Z(), item8.__n78998f793778bde12540f073(), true);
+								}
+							}
+							break;
+						}
+					}
+					foreach (ExportApi.ExportContext2 item9 in list)
+					{
+						yd.shqTH.Rows.Add(text3, item9.ytPx1Z(), item9.__n78998f793778bde12540f073());
+					}
+					// Each configured filter field with no list field of the same display name
+					// (ignoring case) is recorded in cse.
+					if (SharePointListExporter.TaskSettings.ListRuleSettings.ApplyExportCondition)
+					{
+						foreach (FieldNameCollection current2 in SharePointListExporter.TaskSettings.FieldNameCollection)
+						{
+							bool flag = false;
+							foreach (ExportApi.ExportContext2 item10 in list)
+							{
+								if (string.Equals(item10.ytPx1Z(), current2.DisplayName, StringComparison.InvariantCultureIgnoreCase))
+								{
+									flag = true;
+								}
+							}
+							if (!flag)
+							{
+								yd.cse.Rows.Add(text3, current2.DisplayName, current2.FieldType, StringTable.ReadText297());
+							}
+						}
+					}
+					yd.csb.AcceptChanges();
+					yd.csc.AcceptChanges();
+					yd.csd.AcceptChanges();
+					yd.shqTH.AcceptChanges();
+					yd.cse.AcceptChanges();
+				}
+				else
+				{
+					// Only the first 7 columns are assigned; the remaining columns of the row keep
+					// their current values.
+					dataRow.ItemArray = new object[7]
+					{
+						text3,
+						drDtpZ.__n7b5f7f6f439c2f30bd56cdbf(),
+						drDtpZ.__ne8c9393ff2519c6b3e0ef511(),
+						drDtpZ.rlHaW(),
+						drDtpZ.__n33654eb28ecc9a8592229a7c(),
+						true,
+						string.Empty
+					};
+					yd.csb.AcceptChanges();
+				}
+			}
+			catch (Exception ex)
+			{
+				// Errors are logged and not rethrown, so WriteXmlAsync still runs afterwards.
+				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText298(), ex.Message);
+			}
+		}
+		private async Task WriteXmlAsync()
+		{
+			await drDtpZ.__n3a21fcf66279c01ec0056d00();
+			string path = SharePointListExporter.unHF7Z + StringTable.ReadText286();
+			try
+			{
+				// The file is truncated or created, so earlier content never remains.
+				using (FileStream stream = new FileStream(path, File.Exists(path) ? FileMode.Truncate : FileMode.Create, FileAccess.Write))
+				{
+					// The XML is written in UTF-16 (Encoding.Unicode).
+					XmlWriter w = new XmlTextWriter(stream, Encoding.Unicode);
+					yd.csa.WriteXml(w);
+				}
+			}
+			catch (Exception ex)
+			{
+				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText287(), StringTable.ReadText288(), ex.Message);
+			}
+		}
+	}
+	/// <summary>
+	/// Runs each queued MetadataExporter. Exceptions are logged here, so one failing export does
+	/// not stop the items that follow.
+	/// </summary>
+	internal sealed class BufferedExportHandler : BufferedProcessor<MetadataExporter>
+	{
+		internal BufferedExportHandler(string name)
+			: base(name)
+		{
+		}
+		/// <summary>
+		/// dop is passed for both parallelism arguments of the base class.
+		/// </summary>
+		internal BufferedExportHandler(string name, int dop, int boundedCapacity)
+			: base(name, dop, dop, boundedCapacity)
+		{
+		}
+		protected override async Task OnBufferedExecution(MetadataExporter data)
+		{
+			try
+			{
+				await data.ExportAsync();
+			}
+			catch (Exception ex)
+			{
+				DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, StringTable.ReadText285(), StringTable.ReadText246(), ex.Message);
+			}
+		}
+	}
+}

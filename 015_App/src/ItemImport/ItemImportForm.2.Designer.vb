@@ -1,0 +1,82 @@
+Namespace ItemImport
+Partial Class ItemImportForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ItemsAddedForImportLabel As System.Windows.Forms.Label
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+    Friend WithEvents MoveUpButton As System.Windows.Forms.Button
+    Friend WithEvents imgButtons As System.Windows.Forms.ImageList
+    Friend WithEvents OK_Button As System.Windows.Forms.Button
+    Friend WithEvents TaskHistoryTitlePanel As System.Windows.Forms.Panel
+    Friend WithEvents MoveTopButton As System.Windows.Forms.Button
+    Friend WithEvents Add_Button As System.Windows.Forms.Button
+    Friend WithEvents DestinationTitlePanel As System.Windows.Forms.Panel
+    Friend WithEvents TitleLabel As System.Windows.Forms.Label
+    Friend WithEvents MoveLastButton As System.Windows.Forms.Button
+    Friend WithEvents SourcePanel As System.Windows.Forms.Panel
+    Friend WithEvents TitlePanel As System.Windows.Forms.Panel
+    Friend WithEvents SourceDestinationSplitter As System.Windows.Forms.Splitter
+    Friend WithEvents OrderingPanel As System.Windows.Forms.Panel
+    Friend WithEvents MoveDownButton As System.Windows.Forms.Button
+    Friend WithEvents DestinationPanel As System.Windows.Forms.Panel
+    Friend WithEvents ItemsToImportGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents BackGroundPanel As System.Windows.Forms.Panel
+    Friend WithEvents imgSource As System.Windows.Forms.ImageList
+    Friend WithEvents SourceTitlePanel As System.Windows.Forms.Panel
+    Friend WithEvents FileSystemFolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents ExploreButton As System.Windows.Forms.Button
+    Friend WithEvents FolderLabel As System.Windows.Forms.Label
+    Friend WithEvents SourceViewList As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents DestinationViewList As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents UserContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents SignInAsDifferentUserToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents RemoveAllButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents RemoveButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SourceTitleLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents SourcePathTextBox As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents GoButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LoggedOnUserDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents SourceTabControl As System.Windows.Forms.TabControl
+    Friend WithEvents ItemsTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents GoToToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents BrowseLevelOptions As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ShowFoldersOnly As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowFilesOnlyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SourceViewOptions As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents RefreshToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SourceItemsCountLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents UpToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents HomeToolStripDropDownButton As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ConnectedSiteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RootSiteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SourceListView As Global.ExportItems.ItemListView
+    Friend WithEvents SourceTreeView As Global.ExportItems.SharePointTreeView
+    Friend WithEvents SearchResultsTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents SearchResultPanel As System.Windows.Forms.Panel
+    Friend WithEvents SearchToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents SearchListView As Global.ExportItems.ItemListView
+    Friend WithEvents SearchTreeView As Global.ExportItems.SharePointTreeView
+    Friend WithEvents AdvancedSearchLinkLabel As System.Windows.Forms.LinkLabel
+    Friend WithEvents SearchButton As System.Windows.Forms.Button
+    Friend WithEvents PageCountLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents PageCountTextBox As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents BackButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents NextButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents InternalSourcePanel As System.Windows.Forms.Panel
+    Friend WithEvents SourceSplitter As System.Windows.Forms.Splitter
+    Friend WithEvents SearchItemsCountLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ValuePanel As System.Windows.Forms.Panel
+    Friend WithEvents AddtoFavoritesButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents FolderURLPanel As System.Windows.Forms.Panel
+    Friend WithEvents FolderURLComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents SearchTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents FolderUrlTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ChangeExportLocationButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents AddToFavoritesCheckBox As System.Windows.Forms.CheckBox
+
+End Class
+End Namespace

@@ -1,0 +1,397 @@
+Namespace MetadataExportPages
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class MetadataExportPage
+    Inherits WizardPageBase
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(MetadataExportPage))
+        Me.FileSystemFolderBrowserDialog = New System.Windows.Forms.FolderBrowserDialog()
+        Me.CreateUnavailableFolderOption = New System.Windows.Forms.CheckBox()
+        Me.CreateLMFCCheckBox = New System.Windows.Forms.CheckBox()
+        Me.MetadataFileSettingsPanel = New System.Windows.Forms.Panel()
+        Me.lvCustomizeMetadata = New System.Windows.Forms.ListView()
+        Me.ColumnHeader3 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader4 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader5 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.btEditMetadataFormat = New System.Windows.Forms.Button()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.FileFormatOptionComboBox = New System.Windows.Forms.ComboBox()
+        Me.Panel3 = New System.Windows.Forms.Panel()
+        Me.AppendMetadataFileRadioButton = New System.Windows.Forms.RadioButton()
+        Me.OverwriteMetadataRadioButton = New System.Windows.Forms.RadioButton()
+        Me.TagTimestampMetadataRadioButton = New System.Windows.Forms.RadioButton()
+        Me.Panel2 = New System.Windows.Forms.Panel()
+        Me.BrowseButton = New System.Windows.Forms.Button()
+        Me.FileOptionsComboBox = New System.Windows.Forms.ComboBox()
+        Me.MetadataFileExportPathTextBox = New System.Windows.Forms.TextBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.ListFolderLocationOption = New System.Windows.Forms.RadioButton()
+        Me.FileOptionLabel = New System.Windows.Forms.Label()
+        Me.DifferentLocationOption = New System.Windows.Forms.RadioButton()
+        Me.ExportFieldDefinitionXmlFileCheckBox = New System.Windows.Forms.CheckBox()
+        Me.FieldDefinitionImageBox = New System.Windows.Forms.PictureBox()
+        Me.BalloonToolTip = New System.Windows.Forms.ToolTip(Me.components)
+        CType(Me.FormViewError, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.MetadataFileSettingsPanel.SuspendLayout()
+        Me.Panel3.SuspendLayout()
+        Me.Panel2.SuspendLayout()
+        CType(Me.FieldDefinitionImageBox, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'CreateUnavailableFolderOption
+        '
+        Me.CreateUnavailableFolderOption.AutoSize = True
+        Me.CreateUnavailableFolderOption.CheckAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.CreateUnavailableFolderOption.Checked = True
+        Me.CreateUnavailableFolderOption.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.CreateUnavailableFolderOption.Location = New System.Drawing.Point(185, 323)
+        Me.CreateUnavailableFolderOption.Name = "CreateUnavailableFolderOption"
+        Me.CreateUnavailableFolderOption.Size = New System.Drawing.Size(194, 17)
+        Me.CreateUnavailableFolderOption.TabIndex = 5
+        Me.CreateUnavailableFolderOption.Text = "Create unavailable folder"
+        Me.CreateUnavailableFolderOption.TextAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.CreateUnavailableFolderOption.UseVisualStyleBackColor = True
+        Me.CreateUnavailableFolderOption.Visible = False
+        '
+        'CreateLMFCCheckBox
+        '
+        Me.CreateLMFCCheckBox.AutoSize = True
+        Me.CreateLMFCCheckBox.Location = New System.Drawing.Point(233, 323)
+        Me.CreateLMFCCheckBox.Name = "CreateLMFCCheckBox"
+        Me.CreateLMFCCheckBox.Size = New System.Drawing.Size(318, 17)
+        Me.CreateLMFCCheckBox.TabIndex = 13
+        Me.CreateLMFCCheckBox.Text = "Create metadata file after exporting document and version (Faster Export)"
+        Me.CreateLMFCCheckBox.UseVisualStyleBackColor = True
+        Me.CreateLMFCCheckBox.Visible = False
+        '
+        'MetadataFileSettingsPanel
+        '
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.lvCustomizeMetadata)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.btEditMetadataFormat)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.Label1)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.Label3)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.FileFormatOptionComboBox)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.Panel3)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.Panel2)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.Label5)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.ListFolderLocationOption)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.FileOptionLabel)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.DifferentLocationOption)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.ExportFieldDefinitionXmlFileCheckBox)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.FieldDefinitionImageBox)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.CreateLMFCCheckBox)
+        Me.MetadataFileSettingsPanel.Controls.Add(Me.CreateUnavailableFolderOption)
+        Me.MetadataFileSettingsPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.MetadataFileSettingsPanel.Location = New System.Drawing.Point(0, 0)
+        Me.MetadataFileSettingsPanel.Name = "MetadataFileSettingsPanel"
+        Me.MetadataFileSettingsPanel.Size = New System.Drawing.Size(661, 347)
+        Me.MetadataFileSettingsPanel.TabIndex = 0
+        '
+        'lvCustomizeMetadata
+        '
+        Me.lvCustomizeMetadata.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lvCustomizeMetadata.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader3, Me.ColumnHeader4, Me.ColumnHeader5, Me.ColumnHeader1})
+        Me.lvCustomizeMetadata.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lvCustomizeMetadata.FullRowSelect = True
+        Me.lvCustomizeMetadata.Location = New System.Drawing.Point(141, 123)
+        Me.lvCustomizeMetadata.Name = "lvCustomizeMetadata"
+        Me.lvCustomizeMetadata.Size = New System.Drawing.Size(423, 141)
+        Me.lvCustomizeMetadata.TabIndex = 113
+        Me.lvCustomizeMetadata.UseCompatibleStateImageBehavior = False
+        Me.lvCustomizeMetadata.View = System.Windows.Forms.View.Details
+        '
+        'ColumnHeader3
+        '
+        Me.ColumnHeader3.Text = "Column name"
+        Me.ColumnHeader3.Width = 95
+        '
+        'ColumnHeader4
+        '
+        Me.ColumnHeader4.Text = "Column type"
+        Me.ColumnHeader4.Width = 90
+        '
+        'ColumnHeader5
+        '
+        Me.ColumnHeader5.Text = "Default format"
+        Me.ColumnHeader5.Width = 110
+        '
+        'ColumnHeader1
+        '
+        Me.ColumnHeader1.Text = "Metadata header"
+        Me.ColumnHeader1.Width = 121
+        '
+        'btEditMetadataFormat
+        '
+        Me.btEditMetadataFormat.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btEditMetadataFormat.Location = New System.Drawing.Point(570, 123)
+        Me.btEditMetadataFormat.Name = "btEditMetadataFormat"
+        Me.btEditMetadataFormat.Size = New System.Drawing.Size(79, 24)
+        Me.btEditMetadataFormat.TabIndex = 114
+        Me.btEditMetadataFormat.Text = "Format data"
+        Me.btEditMetadataFormat.UseVisualStyleBackColor = True
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(15, 123)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(120, 34)
+        Me.Label1.TabIndex = 115
+        Me.Label1.Text = "Formats for metadata types:"
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(376, 46)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(201, 13)
+        Me.Label3.TabIndex = 112
+        Me.Label3.Text = "Select metadata format for Excel workbooks"
+        '
+        'FileFormatOptionComboBox
+        '
+        Me.FileFormatOptionComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.FileFormatOptionComboBox.Enabled = False
+        Me.FileFormatOptionComboBox.FormattingEnabled = True
+        Me.FileFormatOptionComboBox.Items.AddRange(New Object() {"CSV", "XML", "HTML", "EXCEL"})
+        Me.FileFormatOptionComboBox.Location = New System.Drawing.Point(278, 43)
+        Me.FileFormatOptionComboBox.Name = "FileFormatOptionComboBox"
+        Me.FileFormatOptionComboBox.Size = New System.Drawing.Size(92, 21)
+        Me.FileFormatOptionComboBox.TabIndex = 6
+        '
+        'Panel3
+        '
+        Me.Panel3.Controls.Add(Me.AppendMetadataFileRadioButton)
+        Me.Panel3.Controls.Add(Me.OverwriteMetadataRadioButton)
+        Me.Panel3.Controls.Add(Me.TagTimestampMetadataRadioButton)
+        Me.Panel3.Location = New System.Drawing.Point(124, 73)
+        Me.Panel3.Name = "Panel3"
+        Me.Panel3.Size = New System.Drawing.Size(484, 27)
+        Me.Panel3.TabIndex = 7
+        '
+        'AppendMetadataFileRadioButton
+        '
+        Me.AppendMetadataFileRadioButton.AutoSize = True
+        Me.AppendMetadataFileRadioButton.Location = New System.Drawing.Point(17, 4)
+        Me.AppendMetadataFileRadioButton.Name = "AppendMetadataFileRadioButton"
+        Me.AppendMetadataFileRadioButton.Size = New System.Drawing.Size(125, 17)
+        Me.AppendMetadataFileRadioButton.TabIndex = 8
+        Me.AppendMetadataFileRadioButton.Text = "Append to metadata"
+        Me.AppendMetadataFileRadioButton.UseVisualStyleBackColor = True
+        '
+        'OverwriteMetadataRadioButton
+        '
+        Me.OverwriteMetadataRadioButton.AutoSize = True
+        Me.OverwriteMetadataRadioButton.Location = New System.Drawing.Point(151, 4)
+        Me.OverwriteMetadataRadioButton.Name = "OverwriteMetadataRadioButton"
+        Me.OverwriteMetadataRadioButton.Size = New System.Drawing.Size(133, 17)
+        Me.OverwriteMetadataRadioButton.TabIndex = 9
+        Me.OverwriteMetadataRadioButton.Text = "Overwrite metadata"
+        Me.OverwriteMetadataRadioButton.UseVisualStyleBackColor = True
+        '
+        'TagTimestampMetadataRadioButton
+        '
+        Me.TagTimestampMetadataRadioButton.AutoSize = True
+        Me.TagTimestampMetadataRadioButton.CheckAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.TagTimestampMetadataRadioButton.Checked = True
+        Me.TagTimestampMetadataRadioButton.Location = New System.Drawing.Point(291, 4)
+        Me.TagTimestampMetadataRadioButton.Name = "TagTimestampMetadataRadioButton"
+        Me.TagTimestampMetadataRadioButton.Size = New System.Drawing.Size(158, 17)
+        Me.TagTimestampMetadataRadioButton.TabIndex = 10
+        Me.TagTimestampMetadataRadioButton.TabStop = True
+        Me.TagTimestampMetadataRadioButton.Text = "Tag timestamp in filename"
+        Me.TagTimestampMetadataRadioButton.UseVisualStyleBackColor = True
+        '
+        'Panel2
+        '
+        Me.Panel2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Panel2.Controls.Add(Me.BrowseButton)
+        Me.Panel2.Controls.Add(Me.FileOptionsComboBox)
+        Me.Panel2.Controls.Add(Me.MetadataFileExportPathTextBox)
+        Me.Panel2.Enabled = False
+        Me.Panel2.Location = New System.Drawing.Point(341, 11)
+        Me.Panel2.Name = "Panel2"
+        Me.Panel2.Size = New System.Drawing.Size(317, 27)
+        Me.Panel2.TabIndex = 2
+        '
+        'BrowseButton
+        '
+        Me.BrowseButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.BrowseButton.Location = New System.Drawing.Point(178, 2)
+        Me.BrowseButton.Name = "BrowseButton"
+        Me.BrowseButton.Size = New System.Drawing.Size(32, 23)
+        Me.BrowseButton.TabIndex = 3
+        Me.BrowseButton.Text = "..."
+        Me.BrowseButton.UseVisualStyleBackColor = True
+        '
+        'FileOptionsComboBox
+        '
+        Me.FileOptionsComboBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.FileOptionsComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.FileOptionsComboBox.FormattingEnabled = True
+        Me.FileOptionsComboBox.Items.AddRange(New Object() {"CSV", "XML", "HTML", "EXCEL"})
+        Me.FileOptionsComboBox.Location = New System.Drawing.Point(216, 3)
+        Me.FileOptionsComboBox.Name = "FileOptionsComboBox"
+        Me.FileOptionsComboBox.Size = New System.Drawing.Size(92, 21)
+        Me.FileOptionsComboBox.TabIndex = 4
+        '
+        'MetadataFileExportPathTextBox
+        '
+        Me.MetadataFileExportPathTextBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.MetadataFileExportPathTextBox.Location = New System.Drawing.Point(2, 4)
+        Me.MetadataFileExportPathTextBox.Name = "MetadataFileExportPathTextBox"
+        Me.MetadataFileExportPathTextBox.Size = New System.Drawing.Size(169, 20)
+        Me.MetadataFileExportPathTextBox.TabIndex = 2
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Location = New System.Drawing.Point(15, 79)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(101, 13)
+        Me.Label5.TabIndex = 109
+        Me.Label5.Text = "Export metadata to:"
+        '
+        'ListFolderLocationOption
+        '
+        Me.ListFolderLocationOption.AutoSize = True
+        Me.ListFolderLocationOption.CheckAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.ListFolderLocationOption.Location = New System.Drawing.Point(141, 44)
+        Me.ListFolderLocationOption.Name = "ListFolderLocationOption"
+        Me.ListFolderLocationOption.Size = New System.Drawing.Size(135, 17)
+        Me.ListFolderLocationOption.TabIndex = 5
+        Me.ListFolderLocationOption.Text = "List's folder location"
+        Me.ListFolderLocationOption.UseVisualStyleBackColor = True
+        '
+        'FileOptionLabel
+        '
+        Me.FileOptionLabel.Location = New System.Drawing.Point(15, 18)
+        Me.FileOptionLabel.Name = "FileOptionLabel"
+        Me.FileOptionLabel.Size = New System.Drawing.Size(103, 31)
+        Me.FileOptionLabel.TabIndex = 102
+        Me.FileOptionLabel.Text = "Select file location settings for metadata: "
+        '
+        'DifferentLocationOption
+        '
+        Me.DifferentLocationOption.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.DifferentLocationOption.AutoSize = True
+        Me.DifferentLocationOption.Checked = True
+        Me.DifferentLocationOption.Location = New System.Drawing.Point(141, 16)
+        Me.DifferentLocationOption.Name = "DifferentLocationOption"
+        Me.DifferentLocationOption.Size = New System.Drawing.Size(194, 17)
+        Me.DifferentLocationOption.TabIndex = 1
+        Me.DifferentLocationOption.TabStop = True
+        Me.DifferentLocationOption.Text = "Different location (File System only)"
+        Me.DifferentLocationOption.UseVisualStyleBackColor = True
+        '
+        'ExportFieldDefinitionXmlFileCheckBox
+        '
+        Me.ExportFieldDefinitionXmlFileCheckBox.AccessibleRole = System.Windows.Forms.AccessibleRole.None
+        Me.ExportFieldDefinitionXmlFileCheckBox.AutoSize = True
+        Me.ExportFieldDefinitionXmlFileCheckBox.Checked = True
+        Me.ExportFieldDefinitionXmlFileCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.ExportFieldDefinitionXmlFileCheckBox.Location = New System.Drawing.Point(88, 324)
+        Me.ExportFieldDefinitionXmlFileCheckBox.Name = "ExportFieldDefinitionXmlFileCheckBox"
+        Me.ExportFieldDefinitionXmlFileCheckBox.Size = New System.Drawing.Size(411, 17)
+        Me.ExportFieldDefinitionXmlFileCheckBox.TabIndex = 9
+        Me.ExportFieldDefinitionXmlFileCheckBox.Text = "Export field mapping from SharePoint list field names to database table column nam" & _
+            "es"
+        Me.ExportFieldDefinitionXmlFileCheckBox.UseVisualStyleBackColor = True
+        Me.ExportFieldDefinitionXmlFileCheckBox.Visible = False
+        '
+        'FieldDefinitionImageBox
+        '
+        Me.FieldDefinitionImageBox.Location = New System.Drawing.Point(535, 324)
+        Me.FieldDefinitionImageBox.Name = "FieldDefinitionImageBox"
+        Me.FieldDefinitionImageBox.Size = New System.Drawing.Size(16, 16)
+        Me.FieldDefinitionImageBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        Me.FieldDefinitionImageBox.TabIndex = 58
+        Me.FieldDefinitionImageBox.TabStop = False
+        Me.BalloonToolTip.SetToolTip(Me.FieldDefinitionImageBox, resources.GetString("FieldDefinitionImageBox.ToolTip"))
+        Me.FieldDefinitionImageBox.Visible = False
+        '
+        'BalloonToolTip
+        '
+        Me.BalloonToolTip.AutoPopDelay = 10000
+        Me.BalloonToolTip.InitialDelay = 100
+        Me.BalloonToolTip.IsBalloon = True
+        Me.BalloonToolTip.ReshowDelay = 0
+        Me.BalloonToolTip.ShowAlways = True
+        Me.BalloonToolTip.ToolTipIcon = System.Windows.Forms.ToolTipIcon.Info
+        Me.BalloonToolTip.ToolTipTitle = "Description"
+        '
+        'MetadataExportPage
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.MetadataFileSettingsPanel)
+        Me.HelpFile = "vscexprt.chm::/create_new_export_start_task.htm"
+        Me.Name = "MetadataFileSettingsView"
+        Me.Size = New System.Drawing.Size(661, 347)
+        Me.ViewTitle = "Metadata File Settings"
+        CType(Me.FormViewError, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.MetadataFileSettingsPanel.ResumeLayout(False)
+        Me.MetadataFileSettingsPanel.PerformLayout()
+        Me.Panel3.ResumeLayout(False)
+        Me.Panel3.PerformLayout()
+        Me.Panel2.ResumeLayout(False)
+        Me.Panel2.PerformLayout()
+        CType(Me.FieldDefinitionImageBox, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents FileSystemFolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents CreateUnavailableFolderOption As System.Windows.Forms.CheckBox
+    Friend WithEvents CreateLMFCCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents MetadataFileSettingsPanel As System.Windows.Forms.Panel
+    Friend WithEvents FieldDefinitionImageBox As System.Windows.Forms.PictureBox
+    Friend WithEvents BalloonToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents ExportFieldDefinitionXmlFileCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents FileFormatOptionComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents AppendMetadataFileRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents OverwriteMetadataRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents TagTimestampMetadataRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents FileOptionsComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents MetadataFileExportPathTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents ListFolderLocationOption As System.Windows.Forms.RadioButton
+    Friend WithEvents FileOptionLabel As System.Windows.Forms.Label
+    Friend WithEvents DifferentLocationOption As System.Windows.Forms.RadioButton
+    Friend WithEvents BrowseButton As System.Windows.Forms.Button
+    Friend WithEvents lvCustomizeMetadata As System.Windows.Forms.ListView
+    Friend WithEvents btEditMetadataFormat As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+End Class
+End Namespace

@@ -1,0 +1,18 @@
+Namespace Pelvera.Windows.Application.UI
+
+    ''' <summary>
+    ''' No explicit values, so members are 0 to 3 in declaration order.
+    ''' </summary>
+    Public Enum MacroFieldParenthesis
+        DollarAndParenthesis
+        AngleParenthesis
+        SquareBrackets
+        FlowerBraces
+    End Enum
+
+    Public Enum ProcessStartThreadUsage
+        CreateNewThreadEverytime = 0
+        ReuseExistingThreadAlways
+    End Enum
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace usynL
+Public Interface IDataExchangeView
+
+    Sub DoDataExchange(ByVal info As Boolean)
+
+End Interface
+End Namespace

@@ -1,0 +1,18 @@
+Namespace usynL
+Public Interface IProcessStatusListener
+
+    Sub OnProcessStatusUpdate(ByVal statusText As String)
+
+    ''' <summary>
+    ''' Overload that also passes completion as a percentage alongside the status text.
+    ''' </summary>
+    Sub OnProcessStatusUpdate(ByVal statusText As String, ByVal percentageCompleted As Integer)
+
+    ''' <summary>
+    ''' Nested in the interface, so callers refer to it as
+    ''' IProcessStatusListener.StatusUpdateEventHandler.
+    ''' </summary>
+    Delegate Sub StatusUpdateEventHandler(ByVal sender As Object, ByVal e As StatusUpdateEventArgs)
+
+End Interface
+End Namespace

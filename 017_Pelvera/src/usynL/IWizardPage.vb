@@ -1,0 +1,17 @@
+Namespace usynL
+''' <summary>
+''' Lifecycle contract for one wizard page; Validate reports whether its input is acceptable.
+''' </summary>
+Public Interface IWizardPage
+
+    Sub Initialize()
+    Sub Load()
+    Sub Save()
+    Sub Activate()
+    Sub Deactivate()
+
+    Function Validate() As Boolean
+
+End Interface
+
+End Namespace

@@ -1,0 +1,7 @@
+namespace Pelvera.XPlica.Exporting.ListManagement
+{
+    using System.CodeDom.Compiler;
+
+    [GeneratedCode("System.Web.Services", "4.7.2053.0")]
+    public delegate void UpdateContentTypeXmlDocumentCompletedEventHandler(object sender, UpdateContentTypeXmlDocumentCompletedEventArgs e);
+}

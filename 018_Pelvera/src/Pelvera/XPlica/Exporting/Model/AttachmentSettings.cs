@@ -1,0 +1,27 @@
+using System.Xml.Serialization;
+
+namespace Pelvera.XPlica.Exporting.Model
+{
+    [XmlType("AttachmentSettings", Namespace = "http://schemas.pelvera.com/xplica2010/attachmentsettings/")]
+    public class AttachmentSettings
+    {
+
+        /// <summary>
+        /// Attachments are taken from SharePoint by default; AttachmentColumn starts empty.
+        /// </summary>
+        [XmlAttribute]
+        public MigrateAttachmentOptions AttachmentOption = MigrateAttachmentOptions.MigrateFromSharePoint;
+        [XmlAttribute]
+        public string AttachmentColumn = "";
+
+        /// <summary>
+        /// This enum is not used by any field in this class.
+        /// </summary>
+        public enum AttachmentsMigrationOrder
+        {
+            SharePoint,
+            MetadataFile
+        }
+    }
+
+}

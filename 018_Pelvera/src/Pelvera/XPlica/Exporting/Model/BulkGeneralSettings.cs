@@ -1,0 +1,34 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    using System.Xml.Serialization;
+    using System.Windows.Forms;
+    using Pelvera.XPlica.Exporting.XPlicaListManagement15;
+
+    [System.Xml.Serialization.XmlType("BulkGeneralSettings", Namespace = "http://schemas.pelvera.com/xplica2010/BulkGeneralSettings/")]
+    public class BulkGeneralSettings
+    {
+
+        [System.Xml.Serialization.XmlAttribute]
+        public IncludeDescendants option;
+
+        [System.Xml.Serialization.XmlAttribute]
+        public Dependencies DependentOption = Dependencies.Include;
+
+        [System.Xml.Serialization.XmlAttribute]
+        public string ParentNode = br.sr();
+        public enum Dependencies
+        {
+            Exclude = 0,
+            Include = 1,
+        }
+        /// <summary>
+        /// Members are written to XML by name, so renaming one breaks reading saved settings.
+        /// </summary>
+        public enum IncludeDescendants
+        {
+            All = 0,
+            Content = 1,
+            None = 2,
+        }
+    }
+}

@@ -1,0 +1,10 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    public enum BulkMigrationObjectType
+    {
+        SiteCollection,
+        Web,
+        List,
+        Folder
+    }
+}

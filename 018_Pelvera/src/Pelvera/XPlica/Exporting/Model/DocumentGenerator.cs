@@ -1,0 +1,81 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    /// <summary>
+    /// Identifies how a check-in comment data should be migrated.
+    /// </summary>
+    public enum CheckInCommentOptions
+    {
+        /// <summary>
+        /// The check-in comment is left empty.
+        /// </summary>
+        DoNotMigrate,
+        FromExternalReferenceFile,
+        FromSource,
+        Specified
+    }
+
+    /// <summary>
+    /// Identifies how a content approval status should be migrated
+    /// </summary>
+    public enum ContentApprovalStatusOptions
+    {
+        Approved,
+        Denied,
+        Pending,
+        Draft,
+        Scheduled,
+        None,
+        /// <summary>
+        /// Unlike the fixed statuses above, this and the next member take the status per document
+        /// from a source.
+        /// </summary>
+        MetadataFileColumn,
+        SharePointColumn
+    }
+
+    /// <summary>
+    /// Identifies how a content type needs to be migrated.
+    /// </summary>
+    public enum ContentTypeOptions
+    {
+        /// <summary>
+        /// Interprets that the content type must be used from the target SharePoint server (default site collection).
+        /// </summary>
+        UseDefault,
+        /// <summary>
+        /// Interprets that the content type must be used by the option specified by user.
+        /// </summary>
+        Specified,
+        /// <summary>
+        /// Interprets that the content type must be used by the value available is the source server.
+        /// </summary>
+        FromSharePoint,
+        /// <summary>
+        /// Interprets that the content type value will be available as value in the meta data file. 
+        /// </summary>
+        FromMetadata
+    };
+
+    /// <summary>
+    /// Chooses where the system date is taken from when a document is written to the target; None
+    /// leaves the date the server assigns.
+    /// </summary>
+    public enum SystemDateUpdateOptions
+    {
+        None,
+        SharePointColumn,
+        MetadataFileColumn
+    }
+
+    /// <summary>
+    /// Chooses which user is recorded as the system user; only Specific takes a value given by the
+    /// user.
+    /// </summary>
+    public enum SystemUserUpdateOptions
+    {
+        None,
+        Specific,
+        MetadataFileColumn,
+        SharePointColumn
+    }
+}

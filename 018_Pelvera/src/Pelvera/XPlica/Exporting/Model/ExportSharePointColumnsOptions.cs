@@ -1,0 +1,10 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    public enum ExportSharePointColumnsOptions
+    {
+        DoNotExport,
+        ExportAllUserDefined,
+        ExportSelected,
+        DoNotExportExcludedColumns
+    }
+}

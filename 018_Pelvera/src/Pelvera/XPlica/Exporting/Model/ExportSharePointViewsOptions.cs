@@ -1,0 +1,10 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    public enum ExportSharePointViewsOptions
+    {
+        DoNotExport,
+        ExportAll,
+        ExportSelected,
+        DoNotExportExcluded
+    }
+}

@@ -1,0 +1,144 @@
+using System.Xml.Serialization;
+using Pelvera.XPlica.Exporting.XPlicaListManagement15;
+
+namespace Pelvera.XPlica.Exporting.Model
+{
+    /// <summary>
+    /// Contains File Options to be used in Exporting 
+    /// </summary>
+
+    [XmlTypeAttribute(Namespace = "http://schemas.vendor.example/xplica2010/fileoptions/", TypeName = "FileOptions")]
+    public class FileOptions
+    {
+        /// <summary>
+        /// XmlSerializer needs a public parameterless constructor.
+        /// </summary>
+        public FileOptions()
+        {
+        }
+
+       
+        /// <summary>
+        /// Enum members are stored by name. Reordering them is harmless, but renaming breaks saved
+        /// profiles. Fields without an initializer take the first member: Option is DontOverwrite,
+        /// UserCheckedOutAction is LeaveAsIs, and DocumentVersioning is LeaveAsIs.
+        /// </summary>
+        public enum CheckedOutUserOptions
+        {
+            LeaveAsIs,
+            Overwrite,
+            CheckIn
+        }
+
+        public enum DocumentStatusOptions
+        {
+            CheckOut,
+            CheckIn
+        }
+
+        public enum DocumentVersioningOptions
+        {
+            LeaveAsIs,
+            KeepSourceVersioningSystem,
+            MajorCheckIn,
+            MinorCheckIn
+        }
+
+        public enum ExistingFileSettingsOptions
+        {
+            DontOverwrite,
+            Overwrite,
+            CreateNewVersion,
+            NewVersions,
+            PrependOrAppend
+        }       
+
+        public enum ExportVersionType
+        {
+            AllVersions,
+            NewVersions,
+            SpecificVersions,
+            LastNVersions,
+            LastNDaysVersions,
+            LatestVersion
+        }
+
+
+        public enum TaskBufferingOptions
+        {
+            /// <summary>
+            /// XmlEnum stores these as "notconfigured", "false" and "true".
+            /// AllowWriteStreamBuffering defaults to NotConfigured.
+            /// </summary>
+            [XmlEnum(Name = "notconfigured")]
+            NotConfigured,
+            [XmlEnum(Name = "false")]
+            False,
+            [XmlEnum(Name = "true")]
+            True
+        }
+
+
+        /// <summary>
+        /// Existing File Settings Options
+        /// </summary>
+        [XmlAttribute]
+        public ExistingFileSettingsOptions Option;
+
+        [XmlAttribute]
+        public CheckedOutUserOptions UserCheckedOutAction;
+
+        [XmlAttribute]
+        public DocumentStatusOptions DocumentStatus = DocumentStatusOptions.CheckIn;
+
+        [XmlAttribute]
+        public DocumentVersioningOptions DocumentVersioning;
+
+        [XmlAttribute]
+        public ExportVersionType VersionType = ExportVersionType.LatestVersion;
+
+        /// <summary>
+        /// This is a string despite the constant's name. The start and end range share the same
+        /// default.
+        /// </summary>
+        [XmlAttribute]
+        public string VersionStartRange = CommonStrings.m_iBatchDescriptorDefaultInteger;
+
+        [XmlAttribute]
+        public string VersionEndRange = CommonStrings.m_iBatchDescriptorDefaultInteger;
+
+        /// <summary>
+        /// The default is 0.
+        /// </summary>
+        [XmlAttribute]
+        public int VersionNRange;
+
+        [XmlAttribute]
+        public string PrependText = "";
+
+        [XmlAttribute]
+        public string AppendText = "";
+
+        [XmlAttribute]
+        public bool RetainCreatedDate;
+
+        [XmlAttribute]
+        public bool RetainModifiedDate;
+
+        [XmlAttribute]
+        public string CheckInComments = "";
+
+        [XmlAttribute]
+        public TaskBufferingOptions AllowWriteStreamBuffering;
+
+        /// <summary>
+        /// 51200 KB is 50 MB (51200 / 1024 = 50).
+        /// </summary>
+        [XmlAttribute]
+        public long BufferingMaxSizeKB=51200;
+
+        [XmlAttribute]
+        public CheckInCommentOptions CheckInCommentOption = CheckInCommentOptions.CheckInCommentsForNewVersions;
+
+    }
+}

@@ -1,0 +1,9 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    public enum FillInFieldAppendType
+    {
+        DoNotAddNewValues,
+        AlwaysAddNewValues,
+        UseSharePointDefault
+    }
+}

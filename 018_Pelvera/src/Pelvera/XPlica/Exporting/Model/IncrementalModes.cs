@@ -1,0 +1,10 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    public enum IncrementalModes
+    {
+        None,
+        SinceLastMigration,
+        SinceUpdate,
+        Changed
+    }
+}

@@ -1,0 +1,8 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    public enum ItemActionOptions
+    {
+        CreateNew,
+        Update
+    }
+}

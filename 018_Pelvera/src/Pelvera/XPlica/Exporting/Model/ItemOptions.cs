@@ -1,0 +1,41 @@
+using System.Xml.Serialization;
+
+namespace Pelvera.XPlica.Exporting.Model
+{
+    [XmlType("FileOptions", Namespace = "http://schemas.pelvera.com/xplica2010/itemoptions/")]
+    public class ItemOptions
+    {
+        /// <summary>
+        /// Existing items get a new version unless a saved file says otherwise.
+        /// </summary>
+        [XmlAttribute]
+        public ExistingItemSettingsOptions Option = ExistingItemSettingsOptions.CreateNewVersion;
+        [XmlAttribute]
+        public ItemActionOptions ItemAction;
+        [XmlAttribute]
+        public ReferenceColumnOption ReferenceColumnOption = ReferenceColumnOption.UseDefaultTemplate;
+        [XmlAttribute]
+        public string ReferenceTemplateName = "";
+        [XmlAttribute]
+        public string AlternateFileNameTag = "";
+        [XmlAttribute]
+        public bool UseCsomApi = true;
+        [XmlAttribute]
+        public bool AddAttachmentRegardlesOfVersion = false;
+
+        /// <summary>
+        /// XmlSerializer stores these by name, so renaming a member makes older files fail to load.
+        /// </summary>
+        public enum ExistingItemSettingsOptions
+        {
+            Skip = 0,
+            Overwrite = 1,
+            CreateNewVersion = 2,
+            CreateNew = 3
+        }
+
+        public ItemOptions()
+        {
+        }
+    }
+}

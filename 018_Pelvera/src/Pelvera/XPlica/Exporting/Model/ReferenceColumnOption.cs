@@ -1,0 +1,9 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    public enum ReferenceColumnOption
+    {
+        UseCommonReference,
+        UseSpecificReference,
+        UseDefaultTemplate
+    }
+}

@@ -1,0 +1,77 @@
+using System.Collections.Generic;
+using System.Xml.Serialization;
+using System.Windows.Forms;
+
+namespace Pelvera.XPlica.Exporting.Model
+{
+    [XmlType("SPContentOptions", Namespace = "http://schemas.pelvera.com/xplica2010/SPContentOptions/")]
+    public class SPContentOptions
+    {
+        /// <summary>
+        /// With no initialiser, existing alerts default to Skip and existing workflows to Skip, the
+        /// zero members.
+        /// </summary>
+        [XmlAttribute]
+        public AlertsConflict ExistingAlerts;
+
+        [XmlAttribute]
+        public WorkflowsConflict ExistingWorkflows;
+
+        /// <summary>
+        /// Both workflow history flags default to false.
+        /// </summary>
+        [XmlAttribute]
+        public bool SiteWorkflowHistory;
+
+        [XmlAttribute]
+        public bool ListWorkflowHistory;
+
+        [XmlAttribute]
+        public WorkflowSettings WorkflowOption = WorkflowSettings.Migrate;
+
+        [XmlAttribute]
+        public WorkflowTypes WorkflowType = WorkflowTypes.Both;
+
+       /// <summary>
+       /// Alerts are migrated by default, even though DoNotMigrate is the zero member of
+       /// AlertOptions.
+       /// </summary>
+       [XmlAttribute]
+        public AlertOptions AlertOption = AlertOptions.Migrate;
+
+        public enum AlertOptions
+        {
+            DoNotMigrate = 0,
+            Migrate = 1
+        }
+
+        public enum AlertsConflict
+        {
+            Skip = 0,
+            Merge = 1,
+            Replace = 2
+        }
+
+        public enum WorkflowSettings
+        {
+            DoNotMigrate = 0,
+            Migrate = 1
+        }
+
+        public enum WorkflowTypes
+        {
+            Site = 0,
+            List = 1,
+            Both = 2
+        }
+
+        /// <summary>
+        /// There is no Merge member here, unlike AlertsConflict.
+        /// </summary>
+        public enum WorkflowsConflict
+        {
+            Skip = 0,
+            Replace = 1
+        }
+    }
+}

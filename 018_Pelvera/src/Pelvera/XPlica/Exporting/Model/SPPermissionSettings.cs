@@ -1,0 +1,75 @@
+using System.Collections.Generic;
+using System.Xml.Serialization;
+
+namespace Pelvera.XPlica.Exporting.Model
+{
+    [XmlType("SPPermissionSettings", Namespace = "http://schemas.pelvera.com/xplica2010/sppermissionSettings/")]
+    public class SPPermissionSettings
+    {
+        /// <summary>
+        /// Permissions apply to both site and list scope by default.
+        /// </summary>
+        [XmlAttribute]
+        public PermissionOptionType optionType = PermissionOptionType.Both;
+        
+        /// <summary>
+        /// This field has no initialiser, so it defaults to Migrate, the zero member.
+        /// </summary>
+        [XmlAttribute]
+        public PermissionOption option;
+
+        [XmlAttribute]
+        public PermissionOption migrateRoles = PermissionOption.Migrate;
+
+        /// <summary>
+        /// When a role already exists at the destination it is updated by default.
+        /// </summary>
+        [XmlAttribute]
+        public updateObjectsOption migrateRolesIfAvailable = updateObjectsOption.Update;
+
+        [XmlAttribute]
+        public PermissionOption migrateUserAndUserGroups = PermissionOption.Migrate;
+
+        [XmlAttribute]
+        public updateObjectsOption migrateUserAndUserGroupsIfAvailable = updateObjectsOption.Update;
+
+        /// <summary>
+        /// By default list inheritance is kept as it is in the source.
+        /// </summary>
+        [XmlAttribute]
+        public ListInheritanceOption migratePermissionsRegardLessOfInheritance = ListInheritanceOption.MaintainAsInSource;
+        
+
+        public enum PermissionOption
+        {
+            Migrate = 0,
+            DoNotMigrate = 1
+        }
+
+        public enum updateObjectsOption
+        {
+            Update = 0,
+            Ignore = 1,
+            Overwrite = 2
+        }
+
+        public enum ListInheritanceOption
+        {
+            MaintainAsInSource = 0,
+            Inherit = 1,
+            BreakInheritance = 2
+        }
+
+        /// <summary>
+        /// Members are saved by name, so Site, List, Both and None must keep their spelling for
+        /// stored settings to load.
+        /// </summary>
+        public enum PermissionOptionType
+        {
+            Site = 0,
+            List = 1,
+            Both = 2,
+            None = 3
+        }
+    }
+}

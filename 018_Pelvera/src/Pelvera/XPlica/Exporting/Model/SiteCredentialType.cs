@@ -1,0 +1,11 @@
+namespace Pelvera.XPlica.Exporting.Model
+{
+    public enum SiteCredentialType
+    {
+        UseCurrentContext,
+        UseStoredProfile,
+        UseCredential,
+        UseInherited,
+        UseFederated
+    }
+}

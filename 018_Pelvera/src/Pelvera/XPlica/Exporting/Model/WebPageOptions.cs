@@ -1,0 +1,71 @@
+using System.Xml.Serialization;
+
+namespace Pelvera.XPlica.Exporting.Model
+{
+    [XmlType("WebPageOptions", Namespace = "http://schemas.pelvera.com/xplica2010/WebPageOptions/")]
+    public class WebPageOptions
+    {
+        /// <summary>
+        /// These three fields have no initialiser and default to their zero members: Migrate,
+        /// AssignFromSource and Migrate.
+        /// </summary>
+        [XmlAttribute]
+        public MasterPageOptions MasterPageOption;
+        [XmlAttribute]
+        public HomePageOptions HomePageOption;
+        [XmlAttribute]
+        public ThemeOptions ThemeOption;
+        /// <summary>
+        /// MigrateRootDocuments defaults to false, while the retain and content type flags below
+        /// start true.
+        /// </summary>
+        [XmlAttribute]
+        public bool MigrateRootDocuments;
+        [XmlAttribute]
+        public bool RetainQuickLaunch = true;
+        [XmlAttribute]
+        public bool RetainTopLinks = true;
+        [XmlAttribute]
+        public bool MigrateContentTypes = true;
+
+        public enum MasterPageOptions
+        {
+            Migrate = 0,
+            DoNotMigrate = 1
+        }
+
+        public enum HomePageOptions
+        {
+            AssignFromSource = 0,
+            DestinationDefault = 1
+        }
+
+        public enum ThemeOptions
+        {
+            Migrate = 0,
+            DoNotMigrate = 1
+        }
+    }
+        /// <summary>
+        /// This type shares the WebPageOptions XML namespace but is a separate top-level class, not
+        /// nested in WebPageOptions.
+        /// </summary>
+        [XmlType("ListOptions", Namespace = "http://schemas.pelvera.com/xplica2010/WebPageOptions/")]
+
+        public class ListOptions
+        {
+            [XmlAttribute]
+            public bool MigrateRootDocuments;
+            [XmlAttribute]
+            public bool RetainQuickLaunch = true;
+            /// <summary>
+            /// Document IDs and list item IDs are retained by default.
+            /// </summary>
+            [XmlAttribute]
+            public bool RetainDocumentId = true;
+            [XmlAttribute]
+            public bool RetainListItemID = true;
+            [XmlAttribute]
+            public bool MigrateContentTypes = true;
+        }
+}

@@ -1,0 +1,9 @@
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    public interface IListItemExport
+    {
+        string GetQueryString();
+
+        ListItemExportHandlerType ExportHandlerType { get; }
+    }
+}

@@ -1,0 +1,9 @@
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    public enum StructureHandler
+    {
+        Skip,
+        Merge,
+        Replace
+    }
+}

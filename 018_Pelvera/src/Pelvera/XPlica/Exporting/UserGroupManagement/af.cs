@@ -1,0 +1,8 @@
+namespace Pelvera.XPlica.Exporting.UserGroupManagement
+{
+    using System.CodeDom.Compiler;
+    using System.ComponentModel;
+
+    [GeneratedCode("System.Web.Services", "4.7.2053.0")]
+    public delegate void RemoveUserFromRoleCompletedEventHandler(object sender, AsyncCompletedEventArgs e);
+}

@@ -1,0 +1,10 @@
+namespace DocumentTools
+{
+    /// <summary>
+    /// View that fills in the details of data already transferred.
+    /// </summary>
+    public interface IDataTransferDetailsView
+    {
+        void LoadDataTransferredDetails();
+    }
+}

@@ -1,0 +1,119 @@
+using System.Collections.Generic;
+using System.Windows.Forms;
+
+
+
+namespace DocumentTools
+{
+    /// <summary>
+    /// View contract for mapping source users and domains to destination ones.
+    /// </summary>
+    public interface IUserMappingView
+    {  
+        void ModifyDomainGridView(string sourceUser, string destinationUser);
+        void ModifyUserGridView(string sourceUser, string destinationUser);
+        /// <summary>
+        /// Keys are source users, so each source can map to only one destination.
+        /// </summary>
+        Dictionary<string, string> GetMappedUsersList();
+        System.Data.DataTable UserMappingTable { get; set; }
+        System.Data.DataTable DomainMappingTable { get; set; }
+    }
+}
+namespace Pelvera.DocKIT
+{
+    public enum NavigationButton
+    {
+        Back,
+        Next,
+        Finish,
+        Cancel
+    }
+    public enum PageNavigation
+    {
+        PreviousPage,
+        NextPage,
+        FinishWizard
+    }
+    /// <summary>
+    /// Outcome of a run or a settings check; several values describe why a run stopped early.
+    /// </summary>
+    public enum RunTaskResult
+    {
+        Incomplete,
+        Completed,
+        ByEvalLimit,
+        ByCancellation,
+        CouldntContinue,
+        CompletedWithWarnings
+    }
+}
+namespace Pelvera.DocKIT.Controls
+{
+    public enum AlternatevlaueType { SharePointDefault, Specified, FromMapping }
+    public enum ApproverCommentOptions { None, MetadataFileColumn, UseSpecifiedValue }
+    public enum CheckInCommentOptions
+    {
+        Default,
+        Specified,
+        FromMetadata,
+        UseFunction
+    }
+    
+    public enum ContentApprovalStatusOptions
+    {
+        Approved,
+        Denied,
+        Pending,
+        Draft,
+        Scheduled,
+        None,
+        MetadataFileColumn,
+        FromCustomProperty
+    }
+    /// <summary>
+    /// Options for choosing a content type for each item.
+    /// </summary>
+    public enum ContentTypeOptions { UseDefault, Specified, FromCustomProperty, FromMetadata, Usefunction, }
+    public enum NameOptions
+    {
+        UseDefault,
+        Specified,
+        FromMetadata,
+        Usefunction        
+    }
+
+    /// <summary>
+    /// Explicit numbers are not in declaration order; stored or compared values depend on these
+    /// numbers, so keep them fixed when adding members.
+    /// </summary>
+    public enum SystemDateUpdateOptions
+    {
+        None = 0,
+        SharePointColumn = 5,
+        MetadataFileColumn = 2,
+        UseAsDestination = 4,
+        UseSpecifiedValue = 6,
+        FileSystem = 1,
+        CustomProperty = 3,
+        UseValueInLastVersion = 7
+    }
+    /// <summary>
+    /// Numbers are set by hand and do not follow declaration order; new members need unused
+    /// numbers.
+    /// </summary>
+    public enum SystemUserUpdateOptions
+    {
+        None = 0,
+        MetadataFileColumn = 2,
+        SharePointColumn = 6,
+        UseAsDestination = 4,
+        UseSpecifiedValue = 1,
+        UseFunction = 7,
+        CustomProperty = 3,
+        SummaryProperty = 5,
+        UseValueInLastVersion = 8,
+        UseMapping = 9
+    }
+    public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value }
+}

@@ -1,0 +1,272 @@
+Imports Pelvera.Windows.Application.Logging
+Imports Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings
+Imports Pelvera.DocKIT.AllList.Updating.Schema.ExportProcessResult
+
+Namespace ActivityLogExport
+    Partial Public Class ActivityLogExporter
+        Inherits AppUtilities.ExportJobBase
+
+
+        ''' <summary>
+        ''' Builds the report from the activity log and task settings saved under ActivityLogPath:
+        ''' an overall summary, then one section per library. The writer's OnEnd always runs, even
+        ''' after a failure.
+        ''' </summary>
+        Private Sub RunExport(ByVal e As ReportWriter)
+            Dim bo As SharePointSession = Nothing
+            Dim i As Boolean = False
+            Try
+                e.OnPrepare()
+                Dim w As String = Nothing
+                Dim p As String = Nothing
+                Try
+                    ' In the code shown, the session is used only to hold the two datasets read
+                    ' below, so it is built with empty credentials.
+                    bo = New SharePointSession("", "", Nothing, CType(4, Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode))
+                    w = ActivityLogPath & ResourceStrings.crq
+                    ' A missing activity log is not an error: i stays False and the report holds
+                    ' only the cqr row.
+                    If IO.File.Exists(w) Then
+                        bo.Current.ReadXml(w)
+                        ' This is set only after ReadXml returns. A log that fails to parse also
+                        ' leads to the cqr row.
+                        i = True
+                    End If
+                    ' If the settings file is missing, TaskSettings keeps no libraries, so the
+                    ' report again falls back to the cqr row.
+                    p = ActivityLogPath & ResourceStrings.crr
+                    If (IO.File.Exists(p)) Then
+                        bo.TaskSettings.ReadXml(p)
+                    End If
+                Catch ex As Exception
+                    ' A load failure is logged and also written into the report as a row, and the
+                    ' report is still built from whatever was read.
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ex.Message)
+                    e.AddRow(New Object() {ex.Message}, True, False, False, "")
+                End Try
+                If (i) Then
+                    Dim l As ListProcessStatisticsDataTable = bo.Current.ListProcessStatistics
+                    Dim d As TaskProcessDetailsDataTable = bo.Current.TaskProcessDetails
+                    Dim s As TaskProcessDetailsRow = Nothing
+                    Dim sd As Integer = 0
+                    Dim q As Integer = 0
+                    Dim b As Integer = 0
+                    Dim bn As Integer = 0
+                    Dim n As Double = 0
+                    Dim h As Integer = 0
+                    Dim bm As Integer = 0
+                    Dim bb As Integer = 0
+                    Dim bg As Integer = 0
+                    Dim bj As Integer = 0
+                    Dim ba As Integer = 0
+                    Dim br As Integer = 0
+                    Dim bc As Integer = 0
+                    Dim be As Integer = 0
+                    Dim m As Double = 0
+                    ' The task-wide error count is taken only when there is exactly one details
+                    ' row. With zero or several rows it stays 0.
+                    If (d.Rows.Count = 1) Then
+                        s = DirectCast(d.Rows(0), TaskProcessDetailsRow)
+                        If (Not (s Is Nothing)) Then
+                            bm = s.TotalTaskErrorCount
+                        End If
+                    End If
+                    If (Not (bo.TaskSettings) Is Nothing) Then
+                        Dim o As LibraryDataTable = bo.TaskSettings.Library
+                        ' ii is the divisor for progress. It is used only inside the ii > 0
+                        ' branch, so it is never zero there.
+                        Dim ii As Integer = o.Rows.Count
+                        Dim g As Integer = 0
+                        If (ii > 0) Then
+                            For Each q1 As LibraryRow In o.Rows
+                                ' Picks the statistics rows whose list matches this library's
+                                ' name. A library can match several rows, and their values are
+                                ' summed.
+                                Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(q1.Name))
+                                Dim a As Integer = 0
+                                Dim u As Integer = 0
+                                Dim z As Integer = 0
+                                Dim bl As Double = 0
+                                Dim bh As Integer = 0
+                                Dim bk As Integer = 0
+                                Dim ad As Integer = 0
+                                Dim ab As Integer = 0
+                                Dim ai As Integer = 0
+                                Dim af As Integer = 0
+                                Dim ae As Integer = 0
+                                Dim ag As Integer = 0
+                                Dim ac As Double = 0
+                                For Each y As ListProcessStatisticsRow In t
+                                    ' A typed row throws if a column holds DBNull. The sums
+                                    ' already added from that row stay counted, and the rest of
+                                    ' that row is skipped.
+                                    Try
+                                        a += y.TotalFolders
+                                        u += y.TotalFiles
+                                        z += y.TotalFileVersions
+                                        bh += y.TotalErrors
+                                        bk += y.FoldersCreated
+                                        ad += y.FoldersDeleted
+                                        ab += y.FilesExported
+                                        ai += y.FileVersionsExported
+                                        af += y.FilesIgnored
+                                        ae += y.FilesCreated
+                                        ag += y.FilesDeleted
+                                    Catch x As Exception
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ResourceStrings.cru, x.Message)
+                                    End Try
+                                Next
+
+                                ' Only libraries with at least one statistics row count toward q
+                                ' and the overall totals.
+                                If (t.Length > 0) Then
+                                    q += 1
+                                    sd += a
+                                    b += u
+                                    bn += z
+                                    n += bl
+                                    bb += bk
+                                    bg += ad
+                                    ' The exported total counts both exported and created files.
+                                    ' For example, 5 exported plus 2 created gives 7.
+                                    bj += ab + ae
+                                    ba += ag
+                                    br += ai
+                                    bc += af
+                                    be += bh
+                                End If
+                            Next
+                            Dim aw As String = CStr(n) & ResourceStrings.crv
+                            Dim at As String = CStr(m) & ResourceStrings.crv
+
+                            h = ii - q
+                            If (h <= 0) Then
+                                h = q
+                            End If
+                            e.AddRow(New Object() {ResourceStrings.crw}, True, False, False, "")
+                            ' The overall summary is written only for the К task type. Other types
+                            ' go straight to the per-library sections.
+                            If (TaskType = ResourceStrings.К) Then
+                                e.AddRow(New Object() {ResourceStrings.crx, q}, False, False, False, "")
+                                e.AddRow(New Object() {ResourceStrings.cry, bb}, False, False, False, "")
+                                e.AddRow(New Object() {ResourceStrings.crz, bg}, False, False, False, "")
+                                e.AddRow(New Object() {ResourceStrings.csa, bj}, False, False, False, "")
+                                e.AddRow(New Object() {ResourceStrings.csb, ba}, False, False, False, "")
+                                e.AddRow(New Object() {ResourceStrings.csc, bc}, False, False, False, "")
+                                e.AddRow(New Object() {ResourceStrings.csd, be}, False, False, False, "")
+                                e.AddRow(New Object() {"", ""}, False, False, False, "")
+                                If (ii > 0) Then
+                                    e.AddRow(New Object() {ResourceStrings.cse}, True, False, False, "")
+                                End If
+                            End If
+                            ' This second pass selects and sums each library again instead of
+                            ' reusing the first pass's values. Any change to the summing must be
+                            ' made in both loops.
+                            For Each y As LibraryRow In o.Rows
+                                Dim t As DataRow() = l.Select(ResourceStrings.crt & Pelvera.Windows.Application.Text.StringFormat.Quotes(y.Name))
+                                Dim x As Integer = 0
+                                Dim a As Integer = 0
+                                Dim ab As Integer = 0
+                                Dim ad As Integer = 0
+                                Dim ae As Integer = 0
+                                Dim af As Integer = 0
+                                Dim ag As Integer = 0
+                                Dim ah As Integer = 0
+                                Dim ai As Integer = 0
+                                Dim aj As Integer = 0
+                                Dim al As Integer = 0
+                                Dim ak As Integer = 0
+                                Dim ac As Double = 0
+                                For Each ac1 As ListProcessStatisticsRow In t
+                                    Try
+                                        a += ac1.TotalFolders
+                                        ab += ac1.TotalFiles
+                                        ad += ac1.TotalFileVersions
+                                        ae += ac1.TotalErrors
+                                        af += ac1.FoldersCreated
+                                        ag += ac1.FilesExported
+                                        ak += ac1.FilesIgnored
+                                        ai += ac1.FilesCreated
+                                        aj += ac1.FilesDeleted
+                                        al += ac1.FoldersDeleted
+                                    Catch q1 As Exception
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.csf, ResourceStrings.cru, q1.Message)
+                                    End Try
+                                Next
+
+                                ' The two layouts differ. The cha layout puts the file section
+                                ' before the folder section. The other layout lists folder rows
+                                ' first and shows ignored files (csq) before errors (csr).
+                                If TaskType = ResourceStrings.cha Then
+                                    If (t.Length > 0) Then
+                                        Dim u As DataRow = t(0)
+                                        x += 1
+                                        e.AddRow(New Object() {ResourceStrings.csg, y(ResourceStrings.bqs)}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csi, ab}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csj}, True, False, False, "")
+                                        ' As in the summary, this adds exported and created files
+                                        ' together.
+                                        e.AddRow(New Object() {ResourceStrings.csk, ag + ai}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csm}, True, False, False, "") 'folder creation section
+                                        e.AddRow(New Object() {ResourceStrings.csn, af}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
+                                        e.AddRow(New Object() {"", ""}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csp, ae}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csc, ak}, False, False, False, "")
+                                        e.AddRow(New Object() {"", ""}, False, False, False, "")
+                                    End If
+                                    ' g counts every library, including those with no statistics,
+                                    ' so progress reaches 100 at the last one. With 3 libraries it
+                                    ' reports 33, 67 and 100.
+                                    g += 1
+                                    UpdateHost.OnProcessStatusUpdate(e.ProcessText, CInt(g / ii * 100))
+                                Else
+                                    If (t.Length > 0) Then
+                                        Dim u As DataRow = t(0)
+                                        x += 1
+                                        e.AddRow(New Object() {ResourceStrings.csg, y(ResourceStrings.bqs)}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csh, a}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csi, ab}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csn, af}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.cso, al}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csk, ag + ai}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csl, aj}, False, False, False, "")
+                                        e.AddRow(New Object() {"", ""}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csq, ak}, False, False, False, "")
+                                        e.AddRow(New Object() {ResourceStrings.csr, ae}, False, False, False, "")
+                                        e.AddRow(New Object() {"", ""}, False, False, False, "")
+                                    End If
+                                    ' This step is identical to the cha branch, so both layouts
+                                    ' advance progress the same way.
+                                    g += 1
+                                    UpdateHost.OnProcessStatusUpdate(e.ProcessText, CInt(g / ii * 100))
+                                End If
+                            Next
+                        Else
+                            ' A settings file with no libraries gives the same cqr row as a
+                            ' missing activity log.
+                            e.AddRow(New Object() {ResourceStrings.cqr}, False, False, False, "")
+                        End If
+                    End If
+                Else
+                    e.AddRow(New Object() {ResourceStrings.cqr}, False, False, False, "")
+                End If
+                ' The page is ended and progress set to 100 even when only the cqr row was
+                ' written.
+                e.OnEndPage()
+                UpdateHost.OnProcessStatusUpdate(e.ProcessText, 100)
+                Return
+            Catch ex As Exception
+                ' An unexpected failure skips OnEndPage, but the Finally block still calls OnEnd.
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceStrings.Д, ResourceStrings.crs, ex.Message)
+                Return
+            Finally
+                bo = Nothing
+                e.OnEnd()
+            End Try
+        End Sub
+
+    End Class
+End Namespace

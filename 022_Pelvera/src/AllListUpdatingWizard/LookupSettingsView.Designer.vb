@@ -1,0 +1,562 @@
+Namespace AllListUpdatingWizard
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class LookupSettingsView
+    Inherits Pelvera.Windows.Application.UI.FormView
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents LookupFileSelectorDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CSVToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolTipManager As System.Windows.Forms.ToolTip
+    Friend WithEvents PnlBody As System.Windows.Forms.Panel
+    Friend WithEvents AllowFillinPanel As System.Windows.Forms.Panel
+    Friend WithEvents AllowFillInSettingsPanel As System.Windows.Forms.Panel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents RenamingPanel As System.Windows.Forms.Panel
+    Friend WithEvents Panel14 As System.Windows.Forms.Panel
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents MaxFileNameLengthTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents MaxFileNameLengthCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents cboFileOptions As System.Windows.Forms.ComboBox
+    Friend WithEvents MaxFolderNameLengthTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents MaxFolderNameLengthCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents cboFolderOptions As System.Windows.Forms.ComboBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents PermissionPanel As System.Windows.Forms.Panel
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents cboPermissionMapping As System.Windows.Forms.ComboBox
+    Friend WithEvents UserPanel As System.Windows.Forms.Panel
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents cboUserMapping As System.Windows.Forms.ComboBox
+    Friend WithEvents DomainPanel As System.Windows.Forms.Panel
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents cboDomainMapping As System.Windows.Forms.ComboBox
+    Friend WithEvents FilePanel As System.Windows.Forms.Panel
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents FileModifiedDateValuePanel As System.Windows.Forms.Panel
+    Friend WithEvents optNo As System.Windows.Forms.RadioButton
+    Friend WithEvents optYes As System.Windows.Forms.RadioButton
+    Friend WithEvents ValidateButton As System.Windows.Forms.Button
+    Friend WithEvents cbocolumnMapping As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel12 As System.Windows.Forms.Panel
+    Friend WithEvents btnManageTemplates As System.Windows.Forms.Button
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.LookupFileSelectorDialog = New System.Windows.Forms.OpenFileDialog()
+        Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.CSVToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ExcelToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ToolTipManager = New System.Windows.Forms.ToolTip(Me.components)
+        Me.PnlBody = New System.Windows.Forms.Panel()
+        Me.AllowFillinPanel = New System.Windows.Forms.Panel()
+        Me.AllowFillInSettingsPanel = New System.Windows.Forms.Panel()
+        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.RenamingPanel = New System.Windows.Forms.Panel()
+        Me.Panel14 = New System.Windows.Forms.Panel()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.MaxFileNameLengthTextBox = New System.Windows.Forms.TextBox()
+        Me.MaxFileNameLengthCheckBox = New System.Windows.Forms.CheckBox()
+        Me.cboFileOptions = New System.Windows.Forms.ComboBox()
+        Me.MaxFolderNameLengthTextBox = New System.Windows.Forms.TextBox()
+        Me.MaxFolderNameLengthCheckBox = New System.Windows.Forms.CheckBox()
+        Me.cboFolderOptions = New System.Windows.Forms.ComboBox()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.PermissionPanel = New System.Windows.Forms.Panel()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.cboPermissionMapping = New System.Windows.Forms.ComboBox()
+        Me.UserPanel = New System.Windows.Forms.Panel()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.cboUserMapping = New System.Windows.Forms.ComboBox()
+        Me.DomainPanel = New System.Windows.Forms.Panel()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.cboDomainMapping = New System.Windows.Forms.ComboBox()
+        Me.FilePanel = New System.Windows.Forms.Panel()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.FileModifiedDateValuePanel = New System.Windows.Forms.Panel()
+        Me.optNo = New System.Windows.Forms.RadioButton()
+        Me.optYes = New System.Windows.Forms.RadioButton()
+        Me.ValidateButton = New System.Windows.Forms.Button()
+        Me.cbocolumnMapping = New System.Windows.Forms.ComboBox()
+        Me.Panel12 = New System.Windows.Forms.Panel()
+        Me.btnManageTemplates = New System.Windows.Forms.Button()
+        Me.Label11 = New System.Windows.Forms.Label()
+        CType(Me.FormViewError, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.ContextMenuStrip1.SuspendLayout()
+        Me.PnlBody.SuspendLayout()
+        Me.AllowFillinPanel.SuspendLayout()
+        Me.AllowFillInSettingsPanel.SuspendLayout()
+        Me.Panel1.SuspendLayout()
+        Me.RenamingPanel.SuspendLayout()
+        Me.Panel14.SuspendLayout()
+        Me.PermissionPanel.SuspendLayout()
+        Me.UserPanel.SuspendLayout()
+        Me.DomainPanel.SuspendLayout()
+        Me.FilePanel.SuspendLayout()
+        Me.FileModifiedDateValuePanel.SuspendLayout()
+        Me.Panel12.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'LookupFileSelectorDialog
+        '
+        Me.LookupFileSelectorDialog.Filter = ResourceStrings.LookupFileSelectorDialogFilter()
+        Me.LookupFileSelectorDialog.Title = ResourceStrings.LookupFileSelectorDialogTitle()
+        '
+        'ContextMenuStrip1
+        '
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CSVToolStripMenuItem, Me.ExcelToolStripMenuItem})
+        Me.ContextMenuStrip1.Name = ResourceStrings.ContextMenuStrip1Name()
+        Me.ContextMenuStrip1.Size = New System.Drawing.Size(111, 48)
+        '
+        'CSVToolStripMenuItem
+        '
+        Me.CSVToolStripMenuItem.Name = ResourceStrings.CSVToolStripMenuItemName()
+        Me.CSVToolStripMenuItem.Size = New System.Drawing.Size(110, 22)
+        Me.CSVToolStripMenuItem.Text = ResourceStrings.CSVToolStripMenuItemText()
+        '
+        'ExcelToolStripMenuItem
+        '
+        Me.ExcelToolStripMenuItem.Name = ResourceStrings.ExcelToolStripMenuItemName()
+        Me.ExcelToolStripMenuItem.Size = New System.Drawing.Size(110, 22)
+        Me.ExcelToolStripMenuItem.Text = ResourceStrings.ExcelToolStripMenuItemText()
+        '
+        'PnlBody
+        '
+        Me.PnlBody.Controls.Add(Me.AllowFillinPanel)
+        Me.PnlBody.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PnlBody.Location = New System.Drawing.Point(0, 0)
+        Me.PnlBody.Name = ResourceStrings.PnlBodyName()
+        Me.PnlBody.Size = New System.Drawing.Size(650, 360)
+        Me.PnlBody.TabIndex = 64
+        '
+        'AllowFillinPanel
+        '
+        Me.AllowFillinPanel.Controls.Add(Me.AllowFillInSettingsPanel)
+        Me.AllowFillinPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.AllowFillinPanel.Location = New System.Drawing.Point(0, 0)
+        Me.AllowFillinPanel.Name = ResourceStrings.AllowFillinPanelName()
+        Me.AllowFillinPanel.Size = New System.Drawing.Size(650, 360)
+        Me.AllowFillinPanel.TabIndex = 78
+        '
+        'AllowFillInSettingsPanel
+        '
+        Me.AllowFillInSettingsPanel.Controls.Add(Me.Panel1)
+        Me.AllowFillInSettingsPanel.Controls.Add(Me.Panel12)
+        Me.AllowFillInSettingsPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.AllowFillInSettingsPanel.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.AllowFillInSettingsPanel.Location = New System.Drawing.Point(0, 0)
+        Me.AllowFillInSettingsPanel.Name = ResourceStrings.AllowFillInSettingsPanelName()
+        Me.AllowFillInSettingsPanel.Size = New System.Drawing.Size(650, 360)
+        Me.AllowFillInSettingsPanel.TabIndex = 74
+        '
+        'Panel1
+        '
+        Me.Panel1.Controls.Add(Me.RenamingPanel)
+        Me.Panel1.Controls.Add(Me.PermissionPanel)
+        Me.Panel1.Controls.Add(Me.UserPanel)
+        Me.Panel1.Controls.Add(Me.DomainPanel)
+        Me.Panel1.Controls.Add(Me.FilePanel)
+        Me.Panel1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Panel1.Location = New System.Drawing.Point(0, 0)
+        Me.Panel1.Name = ResourceStrings.Panel1Name()
+        Me.Panel1.Size = New System.Drawing.Size(650, 333)
+        Me.Panel1.TabIndex = 69
+        '
+        'RenamingPanel
+        '
+        Me.RenamingPanel.Controls.Add(Me.Panel14)
+        Me.RenamingPanel.Controls.Add(Me.MaxFolderNameLengthTextBox)
+        Me.RenamingPanel.Controls.Add(Me.MaxFolderNameLengthCheckBox)
+        Me.RenamingPanel.Controls.Add(Me.cboFolderOptions)
+        Me.RenamingPanel.Controls.Add(Me.Label2)
+        Me.RenamingPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.RenamingPanel.Location = New System.Drawing.Point(0, 156)
+        Me.RenamingPanel.Name = ResourceStrings.RenamingPanelName()
+        Me.RenamingPanel.Size = New System.Drawing.Size(650, 66)
+        Me.RenamingPanel.TabIndex = 84
+        Me.RenamingPanel.Visible = False
+        '
+        'Panel14
+        '
+        Me.Panel14.Controls.Add(Me.Label6)
+        Me.Panel14.Controls.Add(Me.MaxFileNameLengthTextBox)
+        Me.Panel14.Controls.Add(Me.MaxFileNameLengthCheckBox)
+        Me.Panel14.Controls.Add(Me.cboFileOptions)
+        Me.Panel14.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.Panel14.Location = New System.Drawing.Point(0, 36)
+        Me.Panel14.Name = ResourceStrings.Panel14Name()
+        Me.Panel14.Size = New System.Drawing.Size(650, 30)
+        Me.Panel14.TabIndex = 59
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label6.Location = New System.Drawing.Point(69, 9)
+        Me.Label6.Name = ResourceStrings.Label6Name()
+        Me.Label6.Size = New System.Drawing.Size(104, 13)
+        Me.Label6.TabIndex = 62
+        Me.Label6.Text = ResourceStrings.Label6Text()
+        '
+        'MaxFileNameLengthTextBox
+        '
+        Me.MaxFileNameLengthTextBox.Enabled = False
+        Me.MaxFileNameLengthTextBox.Location = New System.Drawing.Point(545, 5)
+        Me.MaxFileNameLengthTextBox.Name = ResourceStrings.MaxFileNameLengthTextBoxName()
+        Me.MaxFileNameLengthTextBox.Size = New System.Drawing.Size(75, 21)
+        Me.MaxFileNameLengthTextBox.TabIndex = 61
+        Me.MaxFileNameLengthTextBox.Text = ResourceStrings.MaxNameLengthDefaultText()
+        '
+        'MaxFileNameLengthCheckBox
+        '
+        Me.MaxFileNameLengthCheckBox.AutoSize = True
+        Me.MaxFileNameLengthCheckBox.Location = New System.Drawing.Point(349, 8)
+        Me.MaxFileNameLengthCheckBox.Name = ResourceStrings.MaxFileNameLengthCheckBoxName()
+        Me.MaxFileNameLengthCheckBox.Size = New System.Drawing.Size(180, 17)
+        Me.MaxFileNameLengthCheckBox.TabIndex = 63
+        Me.MaxFileNameLengthCheckBox.Text = ResourceStrings.MaxFileNameLengthCheckBoxText()
+        Me.MaxFileNameLengthCheckBox.UseVisualStyleBackColor = True
+        '
+        'cboFileOptions
+        '
+        Me.cboFileOptions.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboFileOptions.FormattingEnabled = True
+        Me.cboFileOptions.Location = New System.Drawing.Point(177, 5)
+        Me.cboFileOptions.Name = ResourceStrings.CboFileOptionsName()
+        Me.cboFileOptions.Size = New System.Drawing.Size(162, 21)
+        Me.cboFileOptions.TabIndex = 60
+        '
+        'MaxFolderNameLengthTextBox
+        '
+        Me.MaxFolderNameLengthTextBox.Enabled = False
+        Me.MaxFolderNameLengthTextBox.Location = New System.Drawing.Point(545, 9)
+        Me.MaxFolderNameLengthTextBox.Name = ResourceStrings.MaxFolderNameLengthTextBoxName()
+        Me.MaxFolderNameLengthTextBox.Size = New System.Drawing.Size(75, 21)
+        Me.MaxFolderNameLengthTextBox.TabIndex = 54
+        Me.MaxFolderNameLengthTextBox.Text = ResourceStrings.MaxNameLengthDefaultText()
+        '
+        'MaxFolderNameLengthCheckBox
+        '
+        Me.MaxFolderNameLengthCheckBox.AutoSize = True
+        Me.MaxFolderNameLengthCheckBox.Location = New System.Drawing.Point(349, 11)
+        Me.MaxFolderNameLengthCheckBox.Name = ResourceStrings.MaxFolderNameLengthCheckBoxName()
+        Me.MaxFolderNameLengthCheckBox.Size = New System.Drawing.Size(194, 17)
+        Me.MaxFolderNameLengthCheckBox.TabIndex = 60
+        Me.MaxFolderNameLengthCheckBox.Text = ResourceStrings.MaxFolderNameLengthCheckBoxText()
+        Me.MaxFolderNameLengthCheckBox.UseVisualStyleBackColor = True
+        '
+        'cboFolderOptions
+        '
+        Me.cboFolderOptions.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboFolderOptions.FormattingEnabled = True
+        Me.cboFolderOptions.Location = New System.Drawing.Point(177, 9)
+        Me.cboFolderOptions.Name = ResourceStrings.CboFolderOptionsName()
+        Me.cboFolderOptions.Size = New System.Drawing.Size(162, 21)
+        Me.cboFolderOptions.TabIndex = 49
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.Location = New System.Drawing.Point(55, 12)
+        Me.Label2.Name = ResourceStrings.Label2Name()
+        Me.Label2.Size = New System.Drawing.Size(118, 13)
+        Me.Label2.TabIndex = 0
+        Me.Label2.Text = ResourceStrings.Label2Text()
+        '
+        'PermissionPanel
+        '
+        Me.PermissionPanel.Controls.Add(Me.Label9)
+        Me.PermissionPanel.Controls.Add(Me.Label8)
+        Me.PermissionPanel.Controls.Add(Me.cboPermissionMapping)
+        Me.PermissionPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.PermissionPanel.Location = New System.Drawing.Point(0, 126)
+        Me.PermissionPanel.Name = ResourceStrings.PermissionPanelName()
+        Me.PermissionPanel.Size = New System.Drawing.Size(650, 30)
+        Me.PermissionPanel.TabIndex = 83
+        Me.PermissionPanel.Visible = False
+        '
+        'Label9
+        '
+        Me.Label9.AutoSize = True
+        Me.Label9.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label9.Location = New System.Drawing.Point(347, 8)
+        Me.Label9.Name = ResourceStrings.Label9Name()
+        Me.Label9.Size = New System.Drawing.Size(168, 13)
+        Me.Label9.TabIndex = 52
+        Me.Label9.Text = ResourceStrings.MappingHintText()
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = True
+        Me.Label8.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label8.Location = New System.Drawing.Point(19, 8)
+        Me.Label8.Name = ResourceStrings.Label8Name()
+        Me.Label8.Size = New System.Drawing.Size(154, 13)
+        Me.Label8.TabIndex = 2
+        Me.Label8.Text = ResourceStrings.Label8Text()
+        '
+        'cboPermissionMapping
+        '
+        Me.cboPermissionMapping.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboPermissionMapping.FormattingEnabled = True
+        Me.cboPermissionMapping.Location = New System.Drawing.Point(177, 5)
+        Me.cboPermissionMapping.Name = ResourceStrings.CboPermissionMappingName()
+        Me.cboPermissionMapping.Size = New System.Drawing.Size(162, 21)
+        Me.cboPermissionMapping.TabIndex = 3
+        '
+        'UserPanel
+        '
+        Me.UserPanel.Controls.Add(Me.Label4)
+        Me.UserPanel.Controls.Add(Me.Label5)
+        Me.UserPanel.Controls.Add(Me.cboUserMapping)
+        Me.UserPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.UserPanel.Location = New System.Drawing.Point(0, 96)
+        Me.UserPanel.Name = ResourceStrings.UserPanelName()
+        Me.UserPanel.Size = New System.Drawing.Size(650, 30)
+        Me.UserPanel.TabIndex = 82
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label4.Location = New System.Drawing.Point(347, 6)
+        Me.Label4.Name = ResourceStrings.Label4Name()
+        Me.Label4.Size = New System.Drawing.Size(274, 13)
+        Me.Label4.TabIndex = 51
+        Me.Label4.Text = ResourceStrings.ManageTemplatesHintText()
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label5.Location = New System.Drawing.Point(9, 6)
+        Me.Label5.Name = ResourceStrings.Label5Name()
+        Me.Label5.Size = New System.Drawing.Size(164, 13)
+        Me.Label5.TabIndex = 50
+        Me.Label5.Text = ResourceStrings.Label5Text()
+        '
+        'cboUserMapping
+        '
+        Me.cboUserMapping.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboUserMapping.FormattingEnabled = True
+        Me.cboUserMapping.Location = New System.Drawing.Point(177, 3)
+        Me.cboUserMapping.Name = ResourceStrings.CboUserMappingName()
+        Me.cboUserMapping.Size = New System.Drawing.Size(162, 21)
+        Me.cboUserMapping.TabIndex = 49
+        '
+        'DomainPanel
+        '
+        Me.DomainPanel.Controls.Add(Me.Label11)
+        Me.DomainPanel.Controls.Add(Me.Label10)
+        Me.DomainPanel.Controls.Add(Me.Label1)
+        Me.DomainPanel.Controls.Add(Me.cboDomainMapping)
+        Me.DomainPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.DomainPanel.Location = New System.Drawing.Point(0, 65)
+        Me.DomainPanel.Name = ResourceStrings.DomainPanelName()
+        Me.DomainPanel.Size = New System.Drawing.Size(650, 31)
+        Me.DomainPanel.TabIndex = 81
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = True
+        Me.Label10.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label10.Location = New System.Drawing.Point(347, 7)
+        Me.Label10.Name = ResourceStrings.Label10Name()
+        Me.Label10.Size = New System.Drawing.Size(168, 13)
+        Me.Label10.TabIndex = 53
+        Me.Label10.Text = ResourceStrings.MappingHintText()
+        Me.Label10.Visible = False
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(34, 7)
+        Me.Label1.Name = ResourceStrings.Label1Name()
+        Me.Label1.Size = New System.Drawing.Size(139, 13)
+        Me.Label1.TabIndex = 48
+        Me.Label1.Text = ResourceStrings.Label1Text()
+        '
+        'cboDomainMapping
+        '
+        Me.cboDomainMapping.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboDomainMapping.FormattingEnabled = True
+        Me.cboDomainMapping.Location = New System.Drawing.Point(177, 4)
+        Me.cboDomainMapping.Name = ResourceStrings.CboDomainMappingName()
+        Me.cboDomainMapping.Size = New System.Drawing.Size(162, 21)
+        Me.cboDomainMapping.TabIndex = 1
+        '
+        'FilePanel
+        '
+        Me.FilePanel.Controls.Add(Me.Label7)
+        Me.FilePanel.Controls.Add(Me.Label3)
+        Me.FilePanel.Controls.Add(Me.FileModifiedDateValuePanel)
+        Me.FilePanel.Controls.Add(Me.ValidateButton)
+        Me.FilePanel.Controls.Add(Me.cbocolumnMapping)
+        Me.FilePanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.FilePanel.Location = New System.Drawing.Point(0, 0)
+        Me.FilePanel.Name = ResourceStrings.FilePanelName()
+        Me.FilePanel.Size = New System.Drawing.Size(650, 65)
+        Me.FilePanel.TabIndex = 66
+        '
+        'Label7
+        '
+        Me.Label7.AutoSize = True
+        Me.Label7.Location = New System.Drawing.Point(174, 42)
+        Me.Label7.Name = ResourceStrings.Label7Name()
+        Me.Label7.Size = New System.Drawing.Size(244, 13)
+        Me.Label7.TabIndex = 55
+        Me.Label7.Text = ResourceStrings.Label7Text()
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label3.Location = New System.Drawing.Point(35, 15)
+        Me.Label3.Name = ResourceStrings.Label3Name()
+        Me.Label3.Size = New System.Drawing.Size(136, 13)
+        Me.Label3.TabIndex = 53
+        Me.Label3.Text = ResourceStrings.Label3Text()
+        '
+        'FileModifiedDateValuePanel
+        '
+        Me.FileModifiedDateValuePanel.Controls.Add(Me.optNo)
+        Me.FileModifiedDateValuePanel.Controls.Add(Me.optYes)
+        Me.FileModifiedDateValuePanel.Location = New System.Drawing.Point(421, 38)
+        Me.FileModifiedDateValuePanel.Name = ResourceStrings.FileModifiedDateValuePanelName()
+        Me.FileModifiedDateValuePanel.Size = New System.Drawing.Size(91, 23)
+        Me.FileModifiedDateValuePanel.TabIndex = 52
+        '
+        'optNo
+        '
+        Me.optNo.AutoSize = True
+        Me.optNo.Location = New System.Drawing.Point(51, 3)
+        Me.optNo.Name = ResourceStrings.OptNoName()
+        Me.optNo.Size = New System.Drawing.Size(38, 17)
+        Me.optNo.TabIndex = 52
+        Me.optNo.Text = ResourceStrings.OptNoText()
+        Me.optNo.UseVisualStyleBackColor = True
+        '
+        'optYes
+        '
+        Me.optYes.AutoSize = True
+        Me.optYes.Checked = True
+        Me.optYes.Location = New System.Drawing.Point(3, 3)
+        Me.optYes.Name = ResourceStrings.OptYesName()
+        Me.optYes.Size = New System.Drawing.Size(42, 17)
+        Me.optYes.TabIndex = 51
+        Me.optYes.TabStop = True
+        Me.optYes.Text = ResourceStrings.OptYesText()
+        Me.optYes.UseVisualStyleBackColor = True
+        '
+        'ValidateButton
+        '
+        Me.ValidateButton.Location = New System.Drawing.Point(359, 9)
+        Me.ValidateButton.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
+        Me.ValidateButton.Name = ResourceStrings.ValidateButtonName()
+        Me.ValidateButton.Size = New System.Drawing.Size(119, 25)
+        Me.ValidateButton.TabIndex = 54
+        Me.ValidateButton.Text = ResourceStrings.ValidateButtonText()
+        Me.ValidateButton.UseVisualStyleBackColor = True
+        Me.ValidateButton.Visible = False
+        '
+        'cbocolumnMapping
+        '
+        Me.cbocolumnMapping.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cbocolumnMapping.FormattingEnabled = True
+        Me.cbocolumnMapping.Location = New System.Drawing.Point(177, 12)
+        Me.cbocolumnMapping.Name = ResourceStrings.CbocolumnMappingName()
+        Me.cbocolumnMapping.Size = New System.Drawing.Size(162, 21)
+        Me.cbocolumnMapping.TabIndex = 51
+        '
+        'Panel12
+        '
+        Me.Panel12.Controls.Add(Me.btnManageTemplates)
+        Me.Panel12.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.Panel12.Location = New System.Drawing.Point(0, 333)
+        Me.Panel12.Name = ResourceStrings.Panel12Name()
+        Me.Panel12.Size = New System.Drawing.Size(650, 27)
+        Me.Panel12.TabIndex = 68
+        '
+        'btnManageTemplates
+        '
+        Me.btnManageTemplates.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnManageTemplates.Location = New System.Drawing.Point(528, 2)
+        Me.btnManageTemplates.Name = ResourceStrings.BtnManageTemplatesName()
+        Me.btnManageTemplates.Size = New System.Drawing.Size(119, 25)
+        Me.btnManageTemplates.TabIndex = 64
+        Me.btnManageTemplates.Text = ResourceStrings.BtnManageTemplatesText()
+        Me.btnManageTemplates.UseVisualStyleBackColor = True
+        '
+        'Label11
+        '
+        Me.Label11.AutoSize = True
+        Me.Label11.Font = New System.Drawing.Font(ResourceStrings.DefaultFontName(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label11.Location = New System.Drawing.Point(348, 7)
+        Me.Label11.Name = ResourceStrings.Label11Name()
+        Me.Label11.Size = New System.Drawing.Size(274, 13)
+        Me.Label11.TabIndex = 54
+        Me.Label11.Text = ResourceStrings.ManageTemplatesHintText()
+        '
+        'LookupSettingsView
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.PnlBody)
+        Me.Description = ResourceStrings.LookupSettingsViewDescription()
+        Me.Name = ResourceStrings.LookupSettingsViewName()
+        Me.Size = New System.Drawing.Size(650, 360)
+        Me.Title = ResourceStrings.LookupSettingsViewTitle()
+        CType(Me.FormViewError, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ContextMenuStrip1.ResumeLayout(False)
+        Me.PnlBody.ResumeLayout(False)
+        Me.AllowFillinPanel.ResumeLayout(False)
+        Me.AllowFillInSettingsPanel.ResumeLayout(False)
+        Me.Panel1.ResumeLayout(False)
+        Me.RenamingPanel.ResumeLayout(False)
+        Me.RenamingPanel.PerformLayout()
+        Me.Panel14.ResumeLayout(False)
+        Me.Panel14.PerformLayout()
+        Me.PermissionPanel.ResumeLayout(False)
+        Me.PermissionPanel.PerformLayout()
+        Me.UserPanel.ResumeLayout(False)
+        Me.UserPanel.PerformLayout()
+        Me.DomainPanel.ResumeLayout(False)
+        Me.DomainPanel.PerformLayout()
+        Me.FilePanel.ResumeLayout(False)
+        Me.FilePanel.PerformLayout()
+        Me.FileModifiedDateValuePanel.ResumeLayout(False)
+        Me.FileModifiedDateValuePanel.PerformLayout()
+        Me.Panel12.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,91 @@
+Namespace Pelvera.Dockit.AllList.UIManagement
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class MutlilineMetadataValuesDialog
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.OKButton = New System.Windows.Forms.Button()
+        Me.CancelMetadataButton = New System.Windows.Forms.Button()
+        Me.MultiMetadataTextBox = New System.Windows.Forms.TextBox()
+        Me.SuspendLayout()
+        '
+        'OKButton
+        '
+        Me.OKButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.OKButton.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.OKButton.Location = New System.Drawing.Point(141, 305)
+        Me.OKButton.Name = ad.axh()
+        Me.OKButton.Size = New System.Drawing.Size(75, 23)
+        Me.OKButton.TabIndex = 1
+        Me.OKButton.Text = ad.axi()
+        Me.OKButton.UseVisualStyleBackColor = True
+        '
+        'CancelMetadataButton
+        '
+        Me.CancelMetadataButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.CancelMetadataButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.CancelMetadataButton.Location = New System.Drawing.Point(222, 305)
+        Me.CancelMetadataButton.Name = ad.bgo()
+        Me.CancelMetadataButton.Size = New System.Drawing.Size(75, 23)
+        Me.CancelMetadataButton.TabIndex = 2
+        Me.CancelMetadataButton.Text = ad.ayg()
+        Me.CancelMetadataButton.UseVisualStyleBackColor = True
+        '
+        'MultiMetadataTextBox
+        '
+        Me.MultiMetadataTextBox.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.MultiMetadataTextBox.Location = New System.Drawing.Point(12, 12)
+        Me.MultiMetadataTextBox.Multiline = True
+        Me.MultiMetadataTextBox.Name = ad.bgr()
+        Me.MultiMetadataTextBox.Size = New System.Drawing.Size(286, 284)
+        Me.MultiMetadataTextBox.TabIndex = 3
+        '
+        'MutlilineMetadataValuesDialog
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.CancelMetadataButton
+        Me.ClientSize = New System.Drawing.Size(310, 335)
+        Me.Controls.Add(Me.MultiMetadataTextBox)
+        Me.Controls.Add(Me.CancelMetadataButton)
+        Me.Controls.Add(Me.OKButton)
+        Me.Font = New System.Drawing.Font(ad.fk(), 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(306, 369)
+        Me.Name = ad.bgs()
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Show
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = ad.bgq()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents OKButton As System.Windows.Forms.Button
+    Friend WithEvents CancelMetadataButton As System.Windows.Forms.Button
+    Friend WithEvents MultiMetadataTextBox As System.Windows.Forms.TextBox
+End Class
+End Namespace

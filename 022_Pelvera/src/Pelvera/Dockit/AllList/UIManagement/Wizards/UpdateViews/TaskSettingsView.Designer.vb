@@ -1,0 +1,1193 @@
+Imports Pelvera
+Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class TaskSettingsView
+    Inherits Pelvera.Windows.Application.UI.FormView
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requerido por el Diseñador de Windows Forms
+    Private components As System.ComponentModel.IContainer
+
+    'NOTA: el Diseñador de Windows Forms necesita el siguiente procedimiento
+    'Se puede modificar usando el Diseñador de Windows Forms.  
+    'No lo modifique con el editor de código.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.lblExportTaskName = New System.Windows.Forms.Label()
+        Me.txtExportTaskName = New System.Windows.Forms.TextBox()
+        Me.optRunNow = New System.Windows.Forms.RadioButton()
+        Me.optCreateSchedule = New System.Windows.Forms.RadioButton()
+        Me.TaskOptionBox = New System.Windows.Forms.GroupBox()
+        Me.optRunLater = New System.Windows.Forms.RadioButton()
+        Me.BaloonTip = New System.Windows.Forms.ToolTip(Me.components)
+        Me.TabControl = New System.Windows.Forms.TabControl()
+        Me.InteractivePage = New System.Windows.Forms.TabPage()
+        Me.InteractivePanel = New System.Windows.Forms.Panel()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.UserContextPanel = New System.Windows.Forms.Panel()
+        Me.InteractivePictureBox = New System.Windows.Forms.PictureBox()
+        Me.PasswordTextBox = New System.Windows.Forms.TextBox()
+        Me.PasswordLabel = New System.Windows.Forms.Label()
+        Me.InteractiveProfileList = New System.Windows.Forms.ComboBox()
+        Me.InteractiveManageProfile = New System.Windows.Forms.Button()
+        Me.UserNameLabel = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.InteractiveAuthenticationCombobox = New System.Windows.Forms.ComboBox()
+        Me.AuthLabel = New System.Windows.Forms.Label()
+        Me.SchedulePage = New System.Windows.Forms.TabPage()
+        Me.SchedulePanel = New System.Windows.Forms.Panel()
+        Me.Panel2 = New System.Windows.Forms.Panel()
+        Me.ScheduleSettingsBox = New System.Windows.Forms.GroupBox()
+        Me.ScheduleSettingsPanel = New System.Windows.Forms.Panel()
+        Me.grpScheduleMonthly = New System.Windows.Forms.GroupBox()
+        Me.cmdSelectMonths = New System.Windows.Forms.Button()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.cmbDayOfWeek = New System.Windows.Forms.ComboBox()
+        Me.cmbWeekPart = New System.Windows.Forms.ComboBox()
+        Me.optWeekPart = New System.Windows.Forms.RadioButton()
+        Me.lblOfTheMonths = New System.Windows.Forms.Label()
+        Me.nudMonthDay = New System.Windows.Forms.NumericUpDown()
+        Me.optDay = New System.Windows.Forms.RadioButton()
+        Me.grpScheduleOnce = New System.Windows.Forms.GroupBox()
+        Me.dtpOnce = New System.Windows.Forms.DateTimePicker()
+        Me.lblRunOn = New System.Windows.Forms.Label()
+        Me.cmdAdvanced = New System.Windows.Forms.Button()
+        Me.dtpStartTime = New System.Windows.Forms.DateTimePicker()
+        Me.lblStartTime = New System.Windows.Forms.Label()
+        Me.lblScheduledTask = New System.Windows.Forms.Label()
+        Me.lblScheduleDescription = New System.Windows.Forms.Label()
+        Me.cmbScheduledTask = New System.Windows.Forms.ComboBox()
+        Me.grpScheduleDaily = New System.Windows.Forms.GroupBox()
+        Me.nudDay = New System.Windows.Forms.NumericUpDown()
+        Me.lblEveryDay = New System.Windows.Forms.Label()
+        Me.lblDays = New System.Windows.Forms.Label()
+        Me.cmdPassword = New System.Windows.Forms.Button()
+        Me.grpScheduleIdle = New System.Windows.Forms.GroupBox()
+        Me.lblMinutes = New System.Windows.Forms.Label()
+        Me.nudIdle = New System.Windows.Forms.NumericUpDown()
+        Me.lblIdleFor = New System.Windows.Forms.Label()
+        Me.lblRunAs = New System.Windows.Forms.Label()
+        Me.grpScheduleWeekly = New System.Windows.Forms.GroupBox()
+        Me.chkSun = New System.Windows.Forms.CheckBox()
+        Me.chkSat = New System.Windows.Forms.CheckBox()
+        Me.chkFri = New System.Windows.Forms.CheckBox()
+        Me.chkThu = New System.Windows.Forms.CheckBox()
+        Me.chkWed = New System.Windows.Forms.CheckBox()
+        Me.chkTue = New System.Windows.Forms.CheckBox()
+        Me.chkMon = New System.Windows.Forms.CheckBox()
+        Me.lblWeeksOn = New System.Windows.Forms.Label()
+        Me.nudWeek = New System.Windows.Forms.NumericUpDown()
+        Me.lblEvery = New System.Windows.Forms.Label()
+        Me.txtRunAs = New System.Windows.Forms.TextBox()
+        Me.SharePointPanel = New System.Windows.Forms.Panel()
+        Me.ConnectAsPanel = New System.Windows.Forms.Panel()
+        Me.Panel3 = New System.Windows.Forms.Panel()
+        Me.ScheduleUserPanel = New System.Windows.Forms.Panel()
+        Me.ProfilePictureBox = New System.Windows.Forms.PictureBox()
+        Me.WebSsoLinkLabel = New System.Windows.Forms.LinkLabel()
+        Me.SchedulePasswordTextBox = New System.Windows.Forms.TextBox()
+        Me.SchedulePasswordLabel = New System.Windows.Forms.Label()
+        Me.ProfileList = New System.Windows.Forms.ComboBox()
+        Me.ManageProfileButton = New System.Windows.Forms.Button()
+        Me.ProfileLabel = New System.Windows.Forms.Label()
+        Me.AuthenticationPanel = New System.Windows.Forms.Panel()
+        Me.AuthenticationLabel = New System.Windows.Forms.Label()
+        Me.AuthenticationComboBox = New System.Windows.Forms.ComboBox()
+        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.ConnectAsLabel = New System.Windows.Forms.Label()
+        Me.btnCategory = New System.Windows.Forms.Button()
+        Me.cbColor = New System.Windows.Forms.ComboBox()
+        Me.lblCategories = New System.Windows.Forms.Label()
+        Me.txtDescription = New System.Windows.Forms.TextBox()
+        Me.lblDescription = New System.Windows.Forms.Label()
+        CType(Me.FormViewError, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TaskOptionBox.SuspendLayout()
+        Me.TabControl.SuspendLayout()
+        Me.InteractivePage.SuspendLayout()
+        Me.InteractivePanel.SuspendLayout()
+        Me.UserContextPanel.SuspendLayout()
+        CType(Me.InteractivePictureBox, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SchedulePage.SuspendLayout()
+        Me.SchedulePanel.SuspendLayout()
+        Me.Panel2.SuspendLayout()
+        Me.ScheduleSettingsBox.SuspendLayout()
+        Me.ScheduleSettingsPanel.SuspendLayout()
+        Me.grpScheduleMonthly.SuspendLayout()
+        CType(Me.nudMonthDay, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.grpScheduleOnce.SuspendLayout()
+        Me.grpScheduleDaily.SuspendLayout()
+        CType(Me.nudDay, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.grpScheduleIdle.SuspendLayout()
+        CType(Me.nudIdle, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.grpScheduleWeekly.SuspendLayout()
+        CType(Me.nudWeek, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SharePointPanel.SuspendLayout()
+        Me.ConnectAsPanel.SuspendLayout()
+        Me.Panel3.SuspendLayout()
+        Me.ScheduleUserPanel.SuspendLayout()
+        CType(Me.ProfilePictureBox, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.AuthenticationPanel.SuspendLayout()
+        Me.Panel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'lblExportTaskName
+        '
+        Me.lblExportTaskName.AutoSize = True
+        Me.lblExportTaskName.Location = New System.Drawing.Point(20, 3)
+        Me.lblExportTaskName.Name = ad.abu
+        Me.lblExportTaskName.Size = New System.Drawing.Size(65, 13)
+        Me.lblExportTaskName.TabIndex = 0
+        Me.lblExportTaskName.Text = ad.abv
+        Me.lblExportTaskName.TextAlign = System.Drawing.ContentAlignment.BottomLeft
+        '
+        'txtExportTaskName
+        '
+        Me.txtExportTaskName.Location = New System.Drawing.Point(120, 0)
+        Me.txtExportTaskName.Name = ad.abw
+        Me.txtExportTaskName.Size = New System.Drawing.Size(307, 20)
+        Me.txtExportTaskName.TabIndex = 1
+        '
+        'optRunNow
+        '
+        Me.optRunNow.AutoSize = True
+        Me.optRunNow.Checked = True
+        Me.optRunNow.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.optRunNow.Location = New System.Drawing.Point(10, 44)
+        Me.optRunNow.Name = ad.abx
+        Me.optRunNow.Size = New System.Drawing.Size(74, 18)
+        Me.optRunNow.TabIndex = 0
+        Me.optRunNow.TabStop = True
+        Me.optRunNow.Text = ad.aby
+        '
+        'optCreateSchedule
+        '
+        Me.optCreateSchedule.AutoSize = True
+        Me.optCreateSchedule.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.optCreateSchedule.Location = New System.Drawing.Point(10, 68)
+        Me.optCreateSchedule.Name = ad.abz
+        Me.optCreateSchedule.Size = New System.Drawing.Size(76, 18)
+        Me.optCreateSchedule.TabIndex = 2
+        Me.optCreateSchedule.Text = ad.aca
+        '
+        'TaskOptionBox
+        '
+        Me.TaskOptionBox.Controls.Add(Me.optRunLater)
+        Me.TaskOptionBox.Controls.Add(Me.optRunNow)
+        Me.TaskOptionBox.Controls.Add(Me.optCreateSchedule)
+        Me.TaskOptionBox.Location = New System.Drawing.Point(13, 95)
+        Me.TaskOptionBox.Name = ad.acb
+        Me.TaskOptionBox.Size = New System.Drawing.Size(101, 97)
+        Me.TaskOptionBox.TabIndex = 2
+        Me.TaskOptionBox.TabStop = False
+        Me.TaskOptionBox.Text = ad.acc
+        '
+        'optRunLater
+        '
+        Me.optRunLater.AutoSize = True
+        Me.optRunLater.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.optRunLater.Location = New System.Drawing.Point(10, 20)
+        Me.optRunLater.Name = ad.acd
+        Me.optRunLater.Size = New System.Drawing.Size(74, 18)
+        Me.optRunLater.TabIndex = 1
+        Me.optRunLater.Text = ad.ace
+        '
+        'BaloonTip
+        '
+        Me.BaloonTip.IsBalloon = True
+        '
+        'TabControl
+        '
+        Me.TabControl.Appearance = System.Windows.Forms.TabAppearance.Buttons
+        Me.TabControl.Controls.Add(Me.InteractivePage)
+        Me.TabControl.Controls.Add(Me.SchedulePage)
+        Me.TabControl.ItemSize = New System.Drawing.Size(0, 1)
+        Me.TabControl.Location = New System.Drawing.Point(120, 86)
+        Me.TabControl.Name = ad.acf
+        Me.TabControl.SelectedIndex = 0
+        Me.TabControl.Size = New System.Drawing.Size(510, 318)
+        Me.TabControl.SizeMode = System.Windows.Forms.TabSizeMode.Fixed
+        Me.TabControl.TabIndex = 18
+        '
+        'InteractivePage
+        '
+        Me.InteractivePage.Controls.Add(Me.InteractivePanel)
+        Me.InteractivePage.Location = New System.Drawing.Point(4, 5)
+        Me.InteractivePage.Name = ad.acg
+        Me.InteractivePage.Padding = New System.Windows.Forms.Padding(3)
+        Me.InteractivePage.Size = New System.Drawing.Size(502, 309)
+        Me.InteractivePage.TabIndex = 0
+        Me.InteractivePage.Text = ad.ach
+        Me.InteractivePage.UseVisualStyleBackColor = True
+        '
+        'InteractivePanel
+        '
+        Me.InteractivePanel.Controls.Add(Me.Label1)
+        Me.InteractivePanel.Controls.Add(Me.UserContextPanel)
+        Me.InteractivePanel.Controls.Add(Me.InteractiveAuthenticationCombobox)
+        Me.InteractivePanel.Controls.Add(Me.AuthLabel)
+        Me.InteractivePanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.InteractivePanel.Location = New System.Drawing.Point(3, 3)
+        Me.InteractivePanel.Name = ad.byg
+        Me.InteractivePanel.Size = New System.Drawing.Size(496, 303)
+        Me.InteractivePanel.TabIndex = 16
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font(ad.fk, 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(2, 2)
+        Me.Label1.Name = ad.fm
+        Me.Label1.Size = New System.Drawing.Size(152, 13)
+        Me.Label1.TabIndex = 8
+        Me.Label1.Text = ad.byh
+        '
+        'UserContextPanel
+        '
+        Me.UserContextPanel.Controls.Add(Me.InteractivePictureBox)
+        Me.UserContextPanel.Controls.Add(Me.PasswordTextBox)
+        Me.UserContextPanel.Controls.Add(Me.PasswordLabel)
+        Me.UserContextPanel.Controls.Add(Me.InteractiveProfileList)
+        Me.UserContextPanel.Controls.Add(Me.InteractiveManageProfile)
+        Me.UserContextPanel.Controls.Add(Me.UserNameLabel)
+        Me.UserContextPanel.Controls.Add(Me.Label2)
+        Me.UserContextPanel.Enabled = False
+        Me.UserContextPanel.Location = New System.Drawing.Point(8, 79)
+        Me.UserContextPanel.Name = ad.xz
+        Me.UserContextPanel.Size = New System.Drawing.Size(480, 83)
+        Me.UserContextPanel.TabIndex = 6
+        '
+        'InteractivePictureBox
+        '
+        Me.InteractivePictureBox.Location = New System.Drawing.Point(358, 8)
+        Me.InteractivePictureBox.Name = ad.byi
+        Me.InteractivePictureBox.Size = New System.Drawing.Size(16, 16)
+        Me.InteractivePictureBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        Me.InteractivePictureBox.TabIndex = 14
+        Me.InteractivePictureBox.TabStop = False
+        Me.InteractivePictureBox.Visible = False
+        '
+        'PasswordTextBox
+        '
+        Me.PasswordTextBox.Location = New System.Drawing.Point(97, 51)
+        Me.PasswordTextBox.Name = ad.ya
+        Me.PasswordTextBox.Size = New System.Drawing.Size(256, 20)
+        Me.PasswordTextBox.TabIndex = 5
+        Me.PasswordTextBox.UseSystemPasswordChar = True
+        '
+        'PasswordLabel
+        '
+        Me.PasswordLabel.AutoSize = True
+        Me.PasswordLabel.Location = New System.Drawing.Point(3, 54)
+        Me.PasswordLabel.Name = ad.yb
+        Me.PasswordLabel.Size = New System.Drawing.Size(59, 13)
+        Me.PasswordLabel.TabIndex = 4
+        Me.PasswordLabel.Text = ad.yc
+        '
+        'InteractiveProfileList
+        '
+        Me.InteractiveProfileList.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.Suggest
+        Me.InteractiveProfileList.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        Me.InteractiveProfileList.FormattingEnabled = True
+        Me.InteractiveProfileList.Location = New System.Drawing.Point(97, 5)
+        Me.InteractiveProfileList.Name = ad.byj
+        Me.InteractiveProfileList.Size = New System.Drawing.Size(256, 21)
+        Me.InteractiveProfileList.TabIndex = 1
+        '
+        'InteractiveManageProfile
+        '
+        Me.InteractiveManageProfile.Location = New System.Drawing.Point(382, 3)
+        Me.InteractiveManageProfile.Name = ad.byk
+        Me.InteractiveManageProfile.Size = New System.Drawing.Size(28, 23)
+        Me.InteractiveManageProfile.TabIndex = 2
+        Me.InteractiveManageProfile.Text = ad.fi
+        Me.InteractiveManageProfile.UseVisualStyleBackColor = True
+        '
+        'UserNameLabel
+        '
+        Me.UserNameLabel.AutoSize = True
+        Me.UserNameLabel.Location = New System.Drawing.Point(3, 8)
+        Me.UserNameLabel.Name = ad.yf
+        Me.UserNameLabel.Size = New System.Drawing.Size(66, 13)
+        Me.UserNameLabel.TabIndex = 0
+        Me.UserNameLabel.Text = ad.yg
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(95, 29)
+        Me.Label2.Name = ad.З
+        Me.Label2.Size = New System.Drawing.Size(254, 13)
+        Me.Label2.TabIndex = 3
+        Me.Label2.Text = ad.yh
+        '
+        'InteractiveAuthenticationCombobox
+        '
+        Me.InteractiveAuthenticationCombobox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.InteractiveAuthenticationCombobox.FormattingEnabled = True
+        Me.InteractiveAuthenticationCombobox.Items.AddRange(New Object() {ad.yi, ad.yj, ad.yk, ad.yl})
+        Me.InteractiveAuthenticationCombobox.Location = New System.Drawing.Point(105, 39)
+        Me.InteractiveAuthenticationCombobox.Name = ad.byl
+        Me.InteractiveAuthenticationCombobox.Size = New System.Drawing.Size(255, 21)
+        Me.InteractiveAuthenticationCombobox.TabIndex = 1
+        '
+        'AuthLabel
+        '
+        Me.AuthLabel.AutoSize = True
+        Me.AuthLabel.Location = New System.Drawing.Point(11, 42)
+        Me.AuthLabel.Name = ad.bym
+        Me.AuthLabel.Size = New System.Drawing.Size(78, 13)
+        Me.AuthLabel.TabIndex = 0
+        Me.AuthLabel.Text = ad.xy
+        '
+        'SchedulePage
+        '
+        Me.SchedulePage.Controls.Add(Me.SchedulePanel)
+        Me.SchedulePage.Location = New System.Drawing.Point(4, 5)
+        Me.SchedulePage.Name = ad.aci
+        Me.SchedulePage.Padding = New System.Windows.Forms.Padding(3)
+        Me.SchedulePage.Size = New System.Drawing.Size(502, 309)
+        Me.SchedulePage.TabIndex = 1
+        Me.SchedulePage.Text = ad.acj
+        Me.SchedulePage.UseVisualStyleBackColor = True
+        '
+        'SchedulePanel
+        '
+        Me.SchedulePanel.Controls.Add(Me.Panel2)
+        Me.SchedulePanel.Controls.Add(Me.SharePointPanel)
+        Me.SchedulePanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SchedulePanel.Location = New System.Drawing.Point(3, 3)
+        Me.SchedulePanel.Name = ad.ack
+        Me.SchedulePanel.Size = New System.Drawing.Size(496, 303)
+        Me.SchedulePanel.TabIndex = 9
+        '
+        'Panel2
+        '
+        Me.Panel2.Controls.Add(Me.ScheduleSettingsBox)
+        Me.Panel2.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Panel2.Location = New System.Drawing.Point(0, 112)
+        Me.Panel2.Name = ad.jc
+        Me.Panel2.Size = New System.Drawing.Size(496, 191)
+        Me.Panel2.TabIndex = 5
+        '
+        'ScheduleSettingsBox
+        '
+        Me.ScheduleSettingsBox.Controls.Add(Me.ScheduleSettingsPanel)
+        Me.ScheduleSettingsBox.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ScheduleSettingsBox.Font = New System.Drawing.Font(ad.fk, 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ScheduleSettingsBox.Location = New System.Drawing.Point(0, 0)
+        Me.ScheduleSettingsBox.Name = ad.acl
+        Me.ScheduleSettingsBox.Size = New System.Drawing.Size(496, 191)
+        Me.ScheduleSettingsBox.TabIndex = 4
+        Me.ScheduleSettingsBox.TabStop = False
+        Me.ScheduleSettingsBox.Text = ad.acm
+        '
+        'ScheduleSettingsPanel
+        '
+        Me.ScheduleSettingsPanel.Controls.Add(Me.grpScheduleMonthly)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.grpScheduleOnce)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.cmdAdvanced)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.dtpStartTime)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.lblStartTime)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.lblScheduledTask)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.lblScheduleDescription)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.cmbScheduledTask)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.grpScheduleDaily)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.cmdPassword)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.grpScheduleIdle)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.lblRunAs)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.grpScheduleWeekly)
+        Me.ScheduleSettingsPanel.Controls.Add(Me.txtRunAs)
+        Me.ScheduleSettingsPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ScheduleSettingsPanel.Font = New System.Drawing.Font(ad.fk, 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ScheduleSettingsPanel.Location = New System.Drawing.Point(3, 17)
+        Me.ScheduleSettingsPanel.Name = ad.acn
+        Me.ScheduleSettingsPanel.Size = New System.Drawing.Size(490, 171)
+        Me.ScheduleSettingsPanel.TabIndex = 61
+        '
+        'grpScheduleMonthly
+        '
+        Me.grpScheduleMonthly.Controls.Add(Me.cmdSelectMonths)
+        Me.grpScheduleMonthly.Controls.Add(Me.Label3)
+        Me.grpScheduleMonthly.Controls.Add(Me.cmbDayOfWeek)
+        Me.grpScheduleMonthly.Controls.Add(Me.cmbWeekPart)
+        Me.grpScheduleMonthly.Controls.Add(Me.optWeekPart)
+        Me.grpScheduleMonthly.Controls.Add(Me.lblOfTheMonths)
+        Me.grpScheduleMonthly.Controls.Add(Me.nudMonthDay)
+        Me.grpScheduleMonthly.Controls.Add(Me.optDay)
+        Me.grpScheduleMonthly.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.grpScheduleMonthly.Location = New System.Drawing.Point(5, 57)
+        Me.grpScheduleMonthly.Name = ad.aco
+        Me.grpScheduleMonthly.Size = New System.Drawing.Size(492, 72)
+        Me.grpScheduleMonthly.TabIndex = 58
+        Me.grpScheduleMonthly.TabStop = False
+        Me.grpScheduleMonthly.Text = ad.acp
+        Me.grpScheduleMonthly.Visible = False
+        '
+        'cmdSelectMonths
+        '
+        Me.cmdSelectMonths.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.cmdSelectMonths.Location = New System.Drawing.Point(380, 44)
+        Me.cmdSelectMonths.Name = ad.acq
+        Me.cmdSelectMonths.Size = New System.Drawing.Size(100, 23)
+        Me.cmdSelectMonths.TabIndex = 7
+        Me.cmdSelectMonths.Text = ad.acr
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.Label3.Location = New System.Drawing.Point(292, 48)
+        Me.Label3.Name = ad.it
+        Me.Label3.Size = New System.Drawing.Size(82, 13)
+        Me.Label3.TabIndex = 6
+        Me.Label3.Text = ad.acs
+        '
+        'cmbDayOfWeek
+        '
+        Me.cmbDayOfWeek.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbDayOfWeek.Items.AddRange(New Object() {ad.zt, ad.zu, ad.zv, ad.zw, ad.zx, ad.zy, ad.zr})
+        Me.cmbDayOfWeek.Location = New System.Drawing.Point(172, 44)
+        Me.cmbDayOfWeek.Name = ad.cac
+        Me.cmbDayOfWeek.Size = New System.Drawing.Size(116, 21)
+        Me.cmbDayOfWeek.TabIndex = 5
+        '
+        'cmbWeekPart
+        '
+        Me.cmbWeekPart.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbWeekPart.Items.AddRange(New Object() {ad.act, ad.acu, ad.acv, ad.acw, ad.acx})
+        Me.cmbWeekPart.Location = New System.Drawing.Point(64, 44)
+        Me.cmbWeekPart.Name = ad.acy
+        Me.cmbWeekPart.Size = New System.Drawing.Size(104, 21)
+        Me.cmbWeekPart.TabIndex = 4
+        '
+        'optWeekPart
+        '
+        Me.optWeekPart.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.optWeekPart.Location = New System.Drawing.Point(20, 44)
+        Me.optWeekPart.Name = ad.acz
+        Me.optWeekPart.Size = New System.Drawing.Size(48, 24)
+        Me.optWeekPart.TabIndex = 3
+        Me.optWeekPart.Text = ad.ada
+        '
+        'lblOfTheMonths
+        '
+        Me.lblOfTheMonths.AutoSize = True
+        Me.lblOfTheMonths.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblOfTheMonths.Location = New System.Drawing.Point(128, 20)
+        Me.lblOfTheMonths.Name = ad.adb
+        Me.lblOfTheMonths.Size = New System.Drawing.Size(82, 13)
+        Me.lblOfTheMonths.TabIndex = 2
+        Me.lblOfTheMonths.Text = ad.acs
+        '
+        'nudMonthDay
+        '
+        Me.nudMonthDay.Location = New System.Drawing.Point(64, 20)
+        Me.nudMonthDay.Maximum = New Decimal(New Integer() {31, 0, 0, 0})
+        Me.nudMonthDay.Name = ad.adc
+        Me.nudMonthDay.Size = New System.Drawing.Size(56, 21)
+        Me.nudMonthDay.TabIndex = 1
+        Me.nudMonthDay.Tag = ad.ade
+        '
+        'optDay
+        '
+        Me.optDay.Checked = True
+        Me.optDay.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.optDay.Location = New System.Drawing.Point(20, 20)
+        Me.optDay.Name = ad.adf
+        Me.optDay.Size = New System.Drawing.Size(48, 15)
+        Me.optDay.TabIndex = 0
+        Me.optDay.TabStop = True
+        Me.optDay.Text = ad.adg
+        '
+        'grpScheduleOnce
+        '
+        Me.grpScheduleOnce.Controls.Add(Me.dtpOnce)
+        Me.grpScheduleOnce.Controls.Add(Me.lblRunOn)
+        Me.grpScheduleOnce.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.grpScheduleOnce.Location = New System.Drawing.Point(5, 57)
+        Me.grpScheduleOnce.Name = ad.adh
+        Me.grpScheduleOnce.Size = New System.Drawing.Size(316, 72)
+        Me.grpScheduleOnce.TabIndex = 59
+        Me.grpScheduleOnce.TabStop = False
+        Me.grpScheduleOnce.Text = ad.adi
+        Me.grpScheduleOnce.Visible = False
+        '
+        'dtpOnce
+        '
+        Me.dtpOnce.Location = New System.Drawing.Point(64, 24)
+        Me.dtpOnce.Name = ad.adj
+        Me.dtpOnce.Size = New System.Drawing.Size(192, 21)
+        Me.dtpOnce.TabIndex = 1
+        '
+        'lblRunOn
+        '
+        Me.lblRunOn.AutoSize = True
+        Me.lblRunOn.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblRunOn.Location = New System.Drawing.Point(20, 24)
+        Me.lblRunOn.Name = ad.adk
+        Me.lblRunOn.Size = New System.Drawing.Size(45, 13)
+        Me.lblRunOn.TabIndex = 0
+        Me.lblRunOn.Text = ad.adl
+        '
+        'cmdAdvanced
+        '
+        Me.cmdAdvanced.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.cmdAdvanced.Location = New System.Drawing.Point(386, 30)
+        Me.cmdAdvanced.Name = ad.adm
+        Me.cmdAdvanced.Size = New System.Drawing.Size(96, 23)
+        Me.cmdAdvanced.TabIndex = 54
+        Me.cmdAdvanced.Text = ad.adn
+        '
+        'dtpStartTime
+        '
+        Me.dtpStartTime.CustomFormat = ad.ado
+        Me.dtpStartTime.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dtpStartTime.Location = New System.Drawing.Point(275, 30)
+        Me.dtpStartTime.Name = ad.adp
+        Me.dtpStartTime.ShowUpDown = True
+        Me.dtpStartTime.Size = New System.Drawing.Size(100, 21)
+        Me.dtpStartTime.TabIndex = 53
+        Me.dtpStartTime.Value = New Date(2006, 8, 8, 11, 32, 0, 0)
+        '
+        'lblStartTime
+        '
+        Me.lblStartTime.AutoSize = True
+        Me.lblStartTime.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblStartTime.Location = New System.Drawing.Point(215, 34)
+        Me.lblStartTime.Name = ad.adq
+        Me.lblStartTime.Size = New System.Drawing.Size(58, 13)
+        Me.lblStartTime.TabIndex = 52
+        Me.lblStartTime.Text = ad.adr
+        Me.lblStartTime.TextAlign = System.Drawing.ContentAlignment.BottomLeft
+        '
+        'lblScheduledTask
+        '
+        Me.lblScheduledTask.AutoSize = True
+        Me.lblScheduledTask.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblScheduledTask.Location = New System.Drawing.Point(5, 34)
+        Me.lblScheduledTask.Name = ad.ads
+        Me.lblScheduledTask.Size = New System.Drawing.Size(54, 13)
+        Me.lblScheduledTask.TabIndex = 50
+        Me.lblScheduledTask.Text = ad.adt
+        Me.lblScheduledTask.TextAlign = System.Drawing.ContentAlignment.BottomLeft
+        '
+        'lblScheduleDescription
+        '
+        Me.lblScheduleDescription.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblScheduleDescription.Location = New System.Drawing.Point(5, 133)
+        Me.lblScheduleDescription.Name = ad.adu
+        Me.lblScheduleDescription.Size = New System.Drawing.Size(488, 33)
+        Me.lblScheduleDescription.TabIndex = 55
+        Me.lblScheduleDescription.Text = ad.adv
+        '
+        'cmbScheduledTask
+        '
+        Me.cmbScheduledTask.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbScheduledTask.Items.AddRange(New Object() {ad.zm, ad.zh, ad.zd, ad.zn, ad.zo, ad.zp, ad.zq})
+        Me.cmbScheduledTask.Location = New System.Drawing.Point(68, 30)
+        Me.cmbScheduledTask.Name = ad.adw
+        Me.cmbScheduledTask.Size = New System.Drawing.Size(140, 21)
+        Me.cmbScheduledTask.TabIndex = 51
+        '
+        'grpScheduleDaily
+        '
+        Me.grpScheduleDaily.Controls.Add(Me.nudDay)
+        Me.grpScheduleDaily.Controls.Add(Me.lblEveryDay)
+        Me.grpScheduleDaily.Controls.Add(Me.lblDays)
+        Me.grpScheduleDaily.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.grpScheduleDaily.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.grpScheduleDaily.Location = New System.Drawing.Point(5, 57)
+        Me.grpScheduleDaily.Name = ad.adx
+        Me.grpScheduleDaily.Size = New System.Drawing.Size(292, 72)
+        Me.grpScheduleDaily.TabIndex = 56
+        Me.grpScheduleDaily.TabStop = False
+        Me.grpScheduleDaily.Text = ad.ady
+        Me.grpScheduleDaily.Visible = False
+        '
+        'nudDay
+        '
+        Me.nudDay.Location = New System.Drawing.Point(65, 24)
+        Me.nudDay.Maximum = New Decimal(New Integer() {9999, 0, 0, 0})
+        Me.nudDay.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.nudDay.Name = ad.adz
+        Me.nudDay.Size = New System.Drawing.Size(64, 21)
+        Me.nudDay.TabIndex = 1
+        Me.nudDay.Tag = ad.aea
+        Me.nudDay.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        '
+        'lblEveryDay
+        '
+        Me.lblEveryDay.AutoSize = True
+        Me.lblEveryDay.BackColor = System.Drawing.SystemColors.Control
+        Me.lblEveryDay.Cursor = System.Windows.Forms.Cursors.Default
+        Me.lblEveryDay.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblEveryDay.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.lblEveryDay.Location = New System.Drawing.Point(20, 24)
+        Me.lblEveryDay.Name = ad.aeb
+        Me.lblEveryDay.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.lblEveryDay.Size = New System.Drawing.Size(35, 13)
+        Me.lblEveryDay.TabIndex = 0
+        Me.lblEveryDay.Text = ad.aec
+        '
+        'lblDays
+        '
+        Me.lblDays.AutoSize = True
+        Me.lblDays.BackColor = System.Drawing.SystemColors.Control
+        Me.lblDays.Cursor = System.Windows.Forms.Cursors.Default
+        Me.lblDays.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblDays.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.lblDays.Location = New System.Drawing.Point(137, 24)
+        Me.lblDays.Name = ad.aed
+        Me.lblDays.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.lblDays.Size = New System.Drawing.Size(38, 13)
+        Me.lblDays.TabIndex = 2
+        Me.lblDays.Text = ad.aee
+        '
+        'cmdPassword
+        '
+        Me.cmdPassword.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.cmdPassword.Location = New System.Drawing.Point(386, 3)
+        Me.cmdPassword.Name = ad.aef
+        Me.cmdPassword.Size = New System.Drawing.Size(96, 23)
+        Me.cmdPassword.TabIndex = 49
+        Me.cmdPassword.Text = ad.aeg
+        '
+        'grpScheduleIdle
+        '
+        Me.grpScheduleIdle.Controls.Add(Me.lblMinutes)
+        Me.grpScheduleIdle.Controls.Add(Me.nudIdle)
+        Me.grpScheduleIdle.Controls.Add(Me.lblIdleFor)
+        Me.grpScheduleIdle.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.grpScheduleIdle.Location = New System.Drawing.Point(5, 57)
+        Me.grpScheduleIdle.Name = ad.aeh
+        Me.grpScheduleIdle.Size = New System.Drawing.Size(352, 72)
+        Me.grpScheduleIdle.TabIndex = 60
+        Me.grpScheduleIdle.TabStop = False
+        Me.grpScheduleIdle.Text = ad.aei
+        Me.grpScheduleIdle.Visible = False
+        '
+        'lblMinutes
+        '
+        Me.lblMinutes.AutoSize = True
+        Me.lblMinutes.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblMinutes.Location = New System.Drawing.Point(276, 24)
+        Me.lblMinutes.Name = ad.aej
+        Me.lblMinutes.Size = New System.Drawing.Size(52, 13)
+        Me.lblMinutes.TabIndex = 2
+        Me.lblMinutes.Text = ad.aek
+        '
+        'nudIdle
+        '
+        Me.nudIdle.Location = New System.Drawing.Point(212, 24)
+        Me.nudIdle.Maximum = New Decimal(New Integer() {999, 0, 0, 0})
+        Me.nudIdle.Name = ad.ael
+        Me.nudIdle.Size = New System.Drawing.Size(56, 21)
+        Me.nudIdle.TabIndex = 1
+        Me.nudIdle.Tag = ad.aem
+        '
+        'lblIdleFor
+        '
+        Me.lblIdleFor.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblIdleFor.Location = New System.Drawing.Point(20, 24)
+        Me.lblIdleFor.Name = ad.aen
+        Me.lblIdleFor.Size = New System.Drawing.Size(208, 23)
+        Me.lblIdleFor.TabIndex = 0
+        Me.lblIdleFor.Text = ad.aeo
+        '
+        'lblRunAs
+        '
+        Me.lblRunAs.AutoSize = True
+        Me.lblRunAs.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblRunAs.Location = New System.Drawing.Point(5, 6)
+        Me.lblRunAs.Name = ad.aep
+        Me.lblRunAs.Size = New System.Drawing.Size(45, 13)
+        Me.lblRunAs.TabIndex = 47
+        Me.lblRunAs.Text = ad.aeq
+        Me.lblRunAs.TextAlign = System.Drawing.ContentAlignment.BottomLeft
+        '
+        'grpScheduleWeekly
+        '
+        Me.grpScheduleWeekly.Controls.Add(Me.chkSun)
+        Me.grpScheduleWeekly.Controls.Add(Me.chkSat)
+        Me.grpScheduleWeekly.Controls.Add(Me.chkFri)
+        Me.grpScheduleWeekly.Controls.Add(Me.chkThu)
+        Me.grpScheduleWeekly.Controls.Add(Me.chkWed)
+        Me.grpScheduleWeekly.Controls.Add(Me.chkTue)
+        Me.grpScheduleWeekly.Controls.Add(Me.chkMon)
+        Me.grpScheduleWeekly.Controls.Add(Me.lblWeeksOn)
+        Me.grpScheduleWeekly.Controls.Add(Me.nudWeek)
+        Me.grpScheduleWeekly.Controls.Add(Me.lblEvery)
+        Me.grpScheduleWeekly.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.grpScheduleWeekly.Location = New System.Drawing.Point(5, 57)
+        Me.grpScheduleWeekly.Name = ad.aer
+        Me.grpScheduleWeekly.Size = New System.Drawing.Size(492, 72)
+        Me.grpScheduleWeekly.TabIndex = 57
+        Me.grpScheduleWeekly.TabStop = False
+        Me.grpScheduleWeekly.Text = ad.aes
+        Me.grpScheduleWeekly.Visible = False
+        '
+        'chkSun
+        '
+        Me.chkSun.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chkSun.Location = New System.Drawing.Point(328, 44)
+        Me.chkSun.Name = ad.aet
+        Me.chkSun.Size = New System.Drawing.Size(44, 16)
+        Me.chkSun.TabIndex = 9
+        Me.chkSun.Text = ad.aeu
+        '
+        'chkSat
+        '
+        Me.chkSat.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chkSat.Location = New System.Drawing.Point(276, 44)
+        Me.chkSat.Name = ad.aev
+        Me.chkSat.Size = New System.Drawing.Size(44, 16)
+        Me.chkSat.TabIndex = 8
+        Me.chkSat.Text = ad.aew
+        '
+        'chkFri
+        '
+        Me.chkFri.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chkFri.Location = New System.Drawing.Point(220, 44)
+        Me.chkFri.Name = ad.aex
+        Me.chkFri.Size = New System.Drawing.Size(44, 16)
+        Me.chkFri.TabIndex = 7
+        Me.chkFri.Text = ad.aey
+        '
+        'chkThu
+        '
+        Me.chkThu.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chkThu.Location = New System.Drawing.Point(376, 24)
+        Me.chkThu.Name = ad.aez
+        Me.chkThu.Size = New System.Drawing.Size(44, 16)
+        Me.chkThu.TabIndex = 6
+        Me.chkThu.Text = ad.afa
+        '
+        'chkWed
+        '
+        Me.chkWed.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chkWed.Location = New System.Drawing.Point(328, 24)
+        Me.chkWed.Name = ad.afb
+        Me.chkWed.Size = New System.Drawing.Size(48, 16)
+        Me.chkWed.TabIndex = 5
+        Me.chkWed.Text = ad.afc
+        '
+        'chkTue
+        '
+        Me.chkTue.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chkTue.Location = New System.Drawing.Point(276, 24)
+        Me.chkTue.Name = ad.afd
+        Me.chkTue.Size = New System.Drawing.Size(44, 16)
+        Me.chkTue.TabIndex = 4
+        Me.chkTue.Text = ad.afe
+        '
+        'chkMon
+        '
+        Me.chkMon.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.chkMon.Location = New System.Drawing.Point(220, 24)
+        Me.chkMon.Name = ad.aff
+        Me.chkMon.Size = New System.Drawing.Size(44, 16)
+        Me.chkMon.TabIndex = 3
+        Me.chkMon.Text = ad.afg
+        '
+        'lblWeeksOn
+        '
+        Me.lblWeeksOn.AutoSize = True
+        Me.lblWeeksOn.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblWeeksOn.Location = New System.Drawing.Point(145, 24)
+        Me.lblWeeksOn.Name = ad.afh
+        Me.lblWeeksOn.Size = New System.Drawing.Size(60, 13)
+        Me.lblWeeksOn.TabIndex = 2
+        Me.lblWeeksOn.Text = ad.afi
+        '
+        'nudWeek
+        '
+        Me.nudWeek.Location = New System.Drawing.Point(65, 24)
+        Me.nudWeek.Maximum = New Decimal(New Integer() {9999, 0, 0, 0})
+        Me.nudWeek.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.nudWeek.Name = ad.afj
+        Me.nudWeek.Size = New System.Drawing.Size(76, 21)
+        Me.nudWeek.TabIndex = 1
+        Me.nudWeek.Tag = ad.aea
+        Me.nudWeek.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        '
+        'lblEvery
+        '
+        Me.lblEvery.AutoSize = True
+        Me.lblEvery.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.lblEvery.Location = New System.Drawing.Point(20, 24)
+        Me.lblEvery.Name = ad.afk
+        Me.lblEvery.Size = New System.Drawing.Size(35, 13)
+        Me.lblEvery.TabIndex = 0
+        Me.lblEvery.Text = ad.aec
+        '
+        'txtRunAs
+        '
+        Me.txtRunAs.Location = New System.Drawing.Point(68, 3)
+        Me.txtRunAs.Name = ad.afl
+        Me.txtRunAs.Size = New System.Drawing.Size(307, 21)
+        Me.txtRunAs.TabIndex = 48
+        '
+        'SharePointPanel
+        '
+        Me.SharePointPanel.Controls.Add(Me.ConnectAsPanel)
+        Me.SharePointPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.SharePointPanel.Location = New System.Drawing.Point(0, 0)
+        Me.SharePointPanel.Name = ad.byn
+        Me.SharePointPanel.Size = New System.Drawing.Size(496, 112)
+        Me.SharePointPanel.TabIndex = 4
+        '
+        'ConnectAsPanel
+        '
+        Me.ConnectAsPanel.Controls.Add(Me.Panel3)
+        Me.ConnectAsPanel.Controls.Add(Me.AuthenticationPanel)
+        Me.ConnectAsPanel.Controls.Add(Me.Panel1)
+        Me.ConnectAsPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ConnectAsPanel.Location = New System.Drawing.Point(0, 0)
+        Me.ConnectAsPanel.Name = ad.byo
+        Me.ConnectAsPanel.Size = New System.Drawing.Size(496, 112)
+        Me.ConnectAsPanel.TabIndex = 12
+        '
+        'Panel3
+        '
+        Me.Panel3.Controls.Add(Me.ScheduleUserPanel)
+        Me.Panel3.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Panel3.Location = New System.Drawing.Point(0, 44)
+        Me.Panel3.Name = ad.ka
+        Me.Panel3.Size = New System.Drawing.Size(496, 68)
+        Me.Panel3.TabIndex = 18
+        '
+        'ScheduleUserPanel
+        '
+        Me.ScheduleUserPanel.Controls.Add(Me.ProfilePictureBox)
+        Me.ScheduleUserPanel.Controls.Add(Me.WebSsoLinkLabel)
+        Me.ScheduleUserPanel.Controls.Add(Me.SchedulePasswordTextBox)
+        Me.ScheduleUserPanel.Controls.Add(Me.SchedulePasswordLabel)
+        Me.ScheduleUserPanel.Controls.Add(Me.ProfileList)
+        Me.ScheduleUserPanel.Controls.Add(Me.ManageProfileButton)
+        Me.ScheduleUserPanel.Controls.Add(Me.ProfileLabel)
+        Me.ScheduleUserPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ScheduleUserPanel.Location = New System.Drawing.Point(0, 0)
+        Me.ScheduleUserPanel.Name = ad.byp
+        Me.ScheduleUserPanel.Size = New System.Drawing.Size(496, 68)
+        Me.ScheduleUserPanel.TabIndex = 15
+        '
+        'ProfilePictureBox
+        '
+        Me.ProfilePictureBox.Location = New System.Drawing.Point(358, 8)
+        Me.ProfilePictureBox.Name = ad.byq
+        Me.ProfilePictureBox.Size = New System.Drawing.Size(16, 16)
+        Me.ProfilePictureBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        Me.ProfilePictureBox.TabIndex = 14
+        Me.ProfilePictureBox.TabStop = False
+        Me.ProfilePictureBox.Visible = False
+        '
+        'WebSsoLinkLabel
+        '
+        Me.WebSsoLinkLabel.AutoSize = True
+        Me.WebSsoLinkLabel.LinkArea = New System.Windows.Forms.LinkArea(0, 41)
+        Me.WebSsoLinkLabel.Location = New System.Drawing.Point(344, 47)
+        Me.WebSsoLinkLabel.Name = ad.byr
+        Me.WebSsoLinkLabel.Size = New System.Drawing.Size(152, 17)
+        Me.WebSsoLinkLabel.TabIndex = 14
+        Me.WebSsoLinkLabel.TabStop = True
+        Me.WebSsoLinkLabel.Text = ad.bys
+        Me.WebSsoLinkLabel.UseCompatibleTextRendering = True
+        '
+        'SchedulePasswordTextBox
+        '
+        Me.SchedulePasswordTextBox.Location = New System.Drawing.Point(97, 32)
+        Me.SchedulePasswordTextBox.Name = ad.byt
+        Me.SchedulePasswordTextBox.Size = New System.Drawing.Size(256, 20)
+        Me.SchedulePasswordTextBox.TabIndex = 5
+        Me.SchedulePasswordTextBox.UseSystemPasswordChar = True
+        '
+        'SchedulePasswordLabel
+        '
+        Me.SchedulePasswordLabel.AutoSize = True
+        Me.SchedulePasswordLabel.Location = New System.Drawing.Point(3, 35)
+        Me.SchedulePasswordLabel.Name = ad.byu
+        Me.SchedulePasswordLabel.Size = New System.Drawing.Size(59, 13)
+        Me.SchedulePasswordLabel.TabIndex = 4
+        Me.SchedulePasswordLabel.Text = ad.yc
+        '
+        'ProfileList
+        '
+        Me.ProfileList.FormattingEnabled = True
+        Me.ProfileList.Location = New System.Drawing.Point(97, 5)
+        Me.ProfileList.Name = ad.yd
+        Me.ProfileList.Size = New System.Drawing.Size(256, 21)
+        Me.ProfileList.TabIndex = 1
+        '
+        'ManageProfileButton
+        '
+        Me.ManageProfileButton.Location = New System.Drawing.Point(382, 3)
+        Me.ManageProfileButton.Name = ad.byv
+        Me.ManageProfileButton.Size = New System.Drawing.Size(28, 23)
+        Me.ManageProfileButton.TabIndex = 2
+        Me.ManageProfileButton.Text = ad.fi
+        Me.ManageProfileButton.UseVisualStyleBackColor = True
+        '
+        'ProfileLabel
+        '
+        Me.ProfileLabel.AutoSize = True
+        Me.ProfileLabel.Location = New System.Drawing.Point(3, 8)
+        Me.ProfileLabel.Name = ad.byw
+        Me.ProfileLabel.Size = New System.Drawing.Size(66, 13)
+        Me.ProfileLabel.TabIndex = 0
+        Me.ProfileLabel.Text = ad.yg
+        '
+        'AuthenticationPanel
+        '
+        Me.AuthenticationPanel.Controls.Add(Me.AuthenticationLabel)
+        Me.AuthenticationPanel.Controls.Add(Me.AuthenticationComboBox)
+        Me.AuthenticationPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.AuthenticationPanel.Location = New System.Drawing.Point(0, 14)
+        Me.AuthenticationPanel.Name = ad.byx
+        Me.AuthenticationPanel.Size = New System.Drawing.Size(496, 30)
+        Me.AuthenticationPanel.TabIndex = 17
+        '
+        'AuthenticationLabel
+        '
+        Me.AuthenticationLabel.AutoSize = True
+        Me.AuthenticationLabel.Location = New System.Drawing.Point(3, 7)
+        Me.AuthenticationLabel.Name = ad.byy
+        Me.AuthenticationLabel.Size = New System.Drawing.Size(78, 13)
+        Me.AuthenticationLabel.TabIndex = 9
+        Me.AuthenticationLabel.Text = ad.xy
+        '
+        'AuthenticationComboBox
+        '
+        Me.AuthenticationComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.AuthenticationComboBox.FormattingEnabled = True
+        Me.AuthenticationComboBox.Items.AddRange(New Object() {ad.yi, ad.yj, ad.yk, ad.yl})
+        Me.AuthenticationComboBox.Location = New System.Drawing.Point(97, 4)
+        Me.AuthenticationComboBox.Name = ad.ym
+        Me.AuthenticationComboBox.Size = New System.Drawing.Size(256, 21)
+        Me.AuthenticationComboBox.TabIndex = 10
+        '
+        'Panel1
+        '
+        Me.Panel1.Controls.Add(Me.ConnectAsLabel)
+        Me.Panel1.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Panel1.Location = New System.Drawing.Point(0, 0)
+        Me.Panel1.Name = ad.mt
+        Me.Panel1.Size = New System.Drawing.Size(496, 14)
+        Me.Panel1.TabIndex = 16
+        '
+        'ConnectAsLabel
+        '
+        Me.ConnectAsLabel.AutoSize = True
+        Me.ConnectAsLabel.Font = New System.Drawing.Font(ad.fk, 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ConnectAsLabel.Location = New System.Drawing.Point(0, -2)
+        Me.ConnectAsLabel.Name = ad.byz
+        Me.ConnectAsLabel.Size = New System.Drawing.Size(152, 13)
+        Me.ConnectAsLabel.TabIndex = 15
+        Me.ConnectAsLabel.Text = ad.byh
+        '
+        'btnCategory
+        '
+        Me.btnCategory.Location = New System.Drawing.Point(442, 33)
+        Me.btnCategory.Name = ad.bza
+        Me.btnCategory.Size = New System.Drawing.Size(28, 23)
+        Me.btnCategory.TabIndex = 96
+        Me.btnCategory.Text = ad.fi
+        Me.btnCategory.UseVisualStyleBackColor = True
+        '
+        'cbColor
+        '
+        Me.cbColor.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawFixed
+        Me.cbColor.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cbColor.FormattingEnabled = True
+        Me.cbColor.Location = New System.Drawing.Point(120, 33)
+        Me.cbColor.Name = ad.afp
+        Me.cbColor.Size = New System.Drawing.Size(307, 21)
+        Me.cbColor.TabIndex = 95
+        '
+        'lblCategories
+        '
+        Me.lblCategories.AutoSize = True
+        Me.lblCategories.Location = New System.Drawing.Point(20, 33)
+        Me.lblCategories.Name = ad.afn
+        Me.lblCategories.Size = New System.Drawing.Size(83, 13)
+        Me.lblCategories.TabIndex = 94
+        Me.lblCategories.Text = ad.afo
+        '
+        'txtDescription
+        '
+        Me.txtDescription.Location = New System.Drawing.Point(120, 60)
+        Me.txtDescription.Name = ad.afq
+        Me.txtDescription.Size = New System.Drawing.Size(307, 20)
+        Me.txtDescription.TabIndex = 98
+        '
+        'lblDescription
+        '
+        Me.lblDescription.AutoSize = True
+        Me.lblDescription.Location = New System.Drawing.Point(22, 63)
+        Me.lblDescription.Name = ad.afr
+        Me.lblDescription.Size = New System.Drawing.Size(63, 13)
+        Me.lblDescription.TabIndex = 97
+        Me.lblDescription.Text = ad.afs
+        Me.lblDescription.TextAlign = System.Drawing.ContentAlignment.BottomLeft
+        '
+        'TaskSettingsView
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.txtDescription)
+        Me.Controls.Add(Me.lblDescription)
+        Me.Controls.Add(Me.btnCategory)
+        Me.Controls.Add(Me.cbColor)
+        Me.Controls.Add(Me.lblCategories)
+        Me.Controls.Add(Me.TabControl)
+        Me.Controls.Add(Me.TaskOptionBox)
+        Me.Controls.Add(Me.lblExportTaskName)
+        Me.Controls.Add(Me.txtExportTaskName)
+        Me.Description = ad.aft
+        Me.Name = ad.xe
+        Me.Size = New System.Drawing.Size(756, 434)
+        Me.Title = ad.afu
+        CType(Me.FormViewError, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TaskOptionBox.ResumeLayout(False)
+        Me.TaskOptionBox.PerformLayout()
+        Me.TabControl.ResumeLayout(False)
+        Me.InteractivePage.ResumeLayout(False)
+        Me.InteractivePanel.ResumeLayout(False)
+        Me.InteractivePanel.PerformLayout()
+        Me.UserContextPanel.ResumeLayout(False)
+        Me.UserContextPanel.PerformLayout()
+        CType(Me.InteractivePictureBox, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SchedulePage.ResumeLayout(False)
+        Me.SchedulePanel.ResumeLayout(False)
+        Me.Panel2.ResumeLayout(False)
+        Me.ScheduleSettingsBox.ResumeLayout(False)
+        Me.ScheduleSettingsPanel.ResumeLayout(False)
+        Me.ScheduleSettingsPanel.PerformLayout()
+        Me.grpScheduleMonthly.ResumeLayout(False)
+        Me.grpScheduleMonthly.PerformLayout()
+        CType(Me.nudMonthDay, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpScheduleOnce.ResumeLayout(False)
+        Me.grpScheduleOnce.PerformLayout()
+        Me.grpScheduleDaily.ResumeLayout(False)
+        Me.grpScheduleDaily.PerformLayout()
+        CType(Me.nudDay, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpScheduleIdle.ResumeLayout(False)
+        Me.grpScheduleIdle.PerformLayout()
+        CType(Me.nudIdle, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.grpScheduleWeekly.ResumeLayout(False)
+        Me.grpScheduleWeekly.PerformLayout()
+        CType(Me.nudWeek, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SharePointPanel.ResumeLayout(False)
+        Me.ConnectAsPanel.ResumeLayout(False)
+        Me.Panel3.ResumeLayout(False)
+        Me.ScheduleUserPanel.ResumeLayout(False)
+        Me.ScheduleUserPanel.PerformLayout()
+        CType(Me.ProfilePictureBox, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.AuthenticationPanel.ResumeLayout(False)
+        Me.AuthenticationPanel.PerformLayout()
+        Me.Panel1.ResumeLayout(False)
+        Me.Panel1.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents lblExportTaskName As System.Windows.Forms.Label
+    Friend WithEvents txtExportTaskName As System.Windows.Forms.TextBox
+    Friend WithEvents optRunNow As System.Windows.Forms.RadioButton
+    Friend WithEvents optCreateSchedule As System.Windows.Forms.RadioButton
+    Friend WithEvents TaskOptionBox As System.Windows.Forms.GroupBox
+    Friend WithEvents optRunLater As System.Windows.Forms.RadioButton
+    Friend WithEvents BaloonTip As System.Windows.Forms.ToolTip
+    Friend WithEvents TabControl As System.Windows.Forms.TabControl
+    Friend WithEvents InteractivePage As System.Windows.Forms.TabPage
+    Friend WithEvents InteractivePanel As System.Windows.Forms.Panel
+    Private WithEvents UserContextPanel As System.Windows.Forms.Panel
+    Friend WithEvents InteractivePictureBox As System.Windows.Forms.PictureBox
+    Private WithEvents PasswordTextBox As System.Windows.Forms.TextBox
+    Private WithEvents PasswordLabel As System.Windows.Forms.Label
+    Friend WithEvents InteractiveProfileList As System.Windows.Forms.ComboBox
+    Friend WithEvents InteractiveManageProfile As System.Windows.Forms.Button
+    Private WithEvents UserNameLabel As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents InteractiveAuthenticationCombobox As System.Windows.Forms.ComboBox
+    Friend WithEvents AuthLabel As System.Windows.Forms.Label
+    Friend WithEvents SchedulePage As System.Windows.Forms.TabPage
+    Friend WithEvents SchedulePanel As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents ScheduleSettingsBox As System.Windows.Forms.GroupBox
+    Friend WithEvents ScheduleSettingsPanel As System.Windows.Forms.Panel
+    Friend WithEvents grpScheduleMonthly As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdSelectMonths As System.Windows.Forms.Button
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents cmbDayOfWeek As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbWeekPart As System.Windows.Forms.ComboBox
+    Friend WithEvents optWeekPart As System.Windows.Forms.RadioButton
+    Friend WithEvents lblOfTheMonths As System.Windows.Forms.Label
+    Friend WithEvents nudMonthDay As System.Windows.Forms.NumericUpDown
+    Friend WithEvents optDay As System.Windows.Forms.RadioButton
+    Friend WithEvents grpScheduleOnce As System.Windows.Forms.GroupBox
+    Friend WithEvents dtpOnce As System.Windows.Forms.DateTimePicker
+    Friend WithEvents lblRunOn As System.Windows.Forms.Label
+    Friend WithEvents cmdAdvanced As System.Windows.Forms.Button
+    Friend WithEvents dtpStartTime As System.Windows.Forms.DateTimePicker
+    Friend WithEvents lblStartTime As System.Windows.Forms.Label
+    Friend WithEvents lblScheduledTask As System.Windows.Forms.Label
+    Friend WithEvents lblScheduleDescription As System.Windows.Forms.Label
+    Friend WithEvents cmbScheduledTask As System.Windows.Forms.ComboBox
+    Friend WithEvents grpScheduleDaily As System.Windows.Forms.GroupBox
+    Friend WithEvents nudDay As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblEveryDay As System.Windows.Forms.Label
+    Friend WithEvents lblDays As System.Windows.Forms.Label
+    Friend WithEvents cmdPassword As System.Windows.Forms.Button
+    Friend WithEvents grpScheduleIdle As System.Windows.Forms.GroupBox
+    Friend WithEvents lblMinutes As System.Windows.Forms.Label
+    Friend WithEvents nudIdle As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblIdleFor As System.Windows.Forms.Label
+    Friend WithEvents lblRunAs As System.Windows.Forms.Label
+    Friend WithEvents grpScheduleWeekly As System.Windows.Forms.GroupBox
+    Friend WithEvents chkSun As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSat As System.Windows.Forms.CheckBox
+    Friend WithEvents chkFri As System.Windows.Forms.CheckBox
+    Friend WithEvents chkThu As System.Windows.Forms.CheckBox
+    Friend WithEvents chkWed As System.Windows.Forms.CheckBox
+    Friend WithEvents chkTue As System.Windows.Forms.CheckBox
+    Friend WithEvents chkMon As System.Windows.Forms.CheckBox
+    Friend WithEvents lblWeeksOn As System.Windows.Forms.Label
+    Friend WithEvents nudWeek As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblEvery As System.Windows.Forms.Label
+    Friend WithEvents txtRunAs As System.Windows.Forms.TextBox
+    Friend WithEvents SharePointPanel As System.Windows.Forms.Panel
+    Friend WithEvents ConnectAsPanel As System.Windows.Forms.Panel
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Private WithEvents ScheduleUserPanel As System.Windows.Forms.Panel
+    Friend WithEvents ProfilePictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents WebSsoLinkLabel As System.Windows.Forms.LinkLabel
+    Private WithEvents SchedulePasswordTextBox As System.Windows.Forms.TextBox
+    Private WithEvents SchedulePasswordLabel As System.Windows.Forms.Label
+    Friend WithEvents ProfileList As System.Windows.Forms.ComboBox
+    Friend WithEvents ManageProfileButton As System.Windows.Forms.Button
+    Private WithEvents ProfileLabel As System.Windows.Forms.Label
+    Friend WithEvents AuthenticationPanel As System.Windows.Forms.Panel
+    Friend WithEvents AuthenticationLabel As System.Windows.Forms.Label
+    Friend WithEvents AuthenticationComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents ConnectAsLabel As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents btnCategory As System.Windows.Forms.Button
+    Friend WithEvents cbColor As System.Windows.Forms.ComboBox
+    Friend WithEvents lblCategories As System.Windows.Forms.Label
+    Friend WithEvents txtDescription As System.Windows.Forms.TextBox
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
+End Class
+End Namespace

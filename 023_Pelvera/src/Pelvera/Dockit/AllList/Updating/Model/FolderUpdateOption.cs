@@ -1,0 +1,13 @@
+namespace Pelvera.DocKIT.AllList.Updating.Model
+{
+    /// <summary>
+    /// Members take implicit values 0 to 3 in declaration order.
+    /// </summary>
+    public enum FolderUpdateOption
+    {
+        UpdateSubFoldersButNotItems,
+        UpdateTopLevelItemsOnly,
+        UpdateAllItemsButNotSubFolders,
+        UpdateAllItemsAndSubFolders,
+    }
+}

@@ -1,0 +1,791 @@
+using System;
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.Data;
+using System.Globalization;
+using System.Text;
+using Pelvera.DocKIT.Controls;
+using Pelvera.Windows.Application.Text;
+using AccountNameParser = __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26;
+using ContentTypeDefinition = __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2;
+using ContentTypeSource = Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource;
+using DocKITListManagement12 = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;
+using DocumentItemData = __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
+using FieldDefinition = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+using ItemDataBase = __n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb;
+using ItemReference = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using ListItemData = __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+using SPContentApprovalStatusType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType;
+using SPMetadataUpdateDetails = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPMetadataUpdateDetails;
+using SPMetadataUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPMetadataUpdateType;
+using SPSystemDateUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPSystemDateUpdateType;
+using SPSystemUserUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPSystemUserUpdateType;
+
+namespace nxZDiZ
+{
+	public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+	{
+		private string tgfWZ(ListItemData item, DataRow row, out bool hasMissingRequired)
+		{
+			StringBuilder messages = new StringBuilder();
+			hasMissingRequired = false;
+			List<FieldDefinition> processedFields = new List<FieldDefinition>();
+			FieldDefinition field;
+			try
+			{
+				// The date kind is switched to Unspecified only while values are converted; the
+				// finally block always puts it back to Utc, even when an exception ends the loop
+				// early.
+				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+				foreach (DataColumn column in gs.bbk)
+				{
+					// A failure on one column is logged and the loop moves to the next column, so
+					// one bad field never stops the others from being validated.
+					try
+					{
+						field = null;
+						// Fields are skipped when unmapped, when they match one of the fixed
+						// system names, when already handled for this item, or when mn reports
+						// them as excluded; processedFields keeps a field that several columns map
+						// to from being validated twice.
+						field = gs.lzLcFZ[column];
+						if (field == null || string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.и(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.acb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Р(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.У(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Ц(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Г(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.к(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adv(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adw(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.в(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| processedFields.Contains(field) || mn(item, field) || (ZLQ3L == b.y.aec()
+								&& !gp.Contains(column.ColumnName)))
+						{
+							continue;
+						}
+
+						processedFields.Add(field);
+						string sourceValue = string.Empty, source = string.Empty;
+
+						// The last matching mapping wins, because the loop does not break; here
+						// the mapping's source text itself is used as the value, not a cell from
+						// the row.
+						foreach (MappingColumns mapping in hd.ColumnMapping.Columns)
+						{
+							if (string.Equals(mapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
+							{
+								source = mapping.Source.Trim();
+								sourceValue = source;
+							}
+						}
+
+						string convertedValue = string.Empty, errorMessage = string.Empty;
+
+						errorMessage = mm(item, field, sourceValue, out convertedValue);
+
+						yIXDe(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
+					}
+					catch (Exception ex)
+					{
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.aeb(), ex.Message);
+					}
+				}
+
+				if (messages.Length == 0)
+				{
+					return string.Empty;
+				}
+				else
+				{
+					return messages.ToString();
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.aeb(), ex.Message);
+			}
+			finally
+			{
+				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+			}
+
+			// Reached only when the outer catch fires, so a caller cannot tell a logged failure
+			// from an item with no messages; hasMissingRequired may still be true.
+			return string.Empty;
+		}
+
+		private string Y3zlt(ListItemData item, DataRow row, out bool hasMissingRequired)
+		{
+			StringBuilder messages = new StringBuilder();
+			hasMissingRequired = false;
+
+			List<FieldDefinition> processedFields = new List<FieldDefinition>();
+			MappingColumns mapping = null;
+			FieldDefinition field;
+
+			try
+			{
+				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+
+				foreach (DataColumn column in gs.bbk)
+				{
+					try
+					{
+						field = null;
+						field = gs.lzLcFZ[column];
+
+						// Same skip rules as tgfWZ, except that a column must always be listed in
+						// HCi25 to be processed here.
+						if (field == null || string.Compare(b.y.aae(), field.ytPx1Z(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.и(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.acb(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Р(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.У(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Ц(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.Г(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.к(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adv(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.adw(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| string.Compare(b.y.в(), field.d6vDpZ(), true, CultureInfo.InvariantCulture) == 0
+							|| processedFields.Contains(field) || mn(item, field)
+							|| (!HCi25.Contains(column.ColumnName)))
+						{
+							continue;
+						}
+
+						processedFields.Add(field);
+						string sourceValue = string.Empty;
+
+						foreach (MappingColumns candidate in hd.ColumnMapping.Columns)
+						{
+							if (string.Equals(candidate.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
+							{
+								mapping = candidate;
+
+								row[candidate.Source.ToString()].ToString().Trim();
+
+								// li reads the cell for this column and sets TEThVZ when reading
+								// fails; that error is added to the messages, and the value it
+								// returned is still converted.
+								sourceValue = li(column.ColumnName, row, out TEThVZ);
+
+								if (string.IsNullOrEmpty(TEThVZ))
+								{
+									break;
+								}
+								else
+								{
+									messages.Append(b.y.adx() + candidate.Destination + b.y.ady() + TEThVZ);
+								}
+
+								break;
+							}
+						}
+
+						string convertedValue = string.Empty, errorMessage = string.Empty;
+
+						errorMessage = mm(item, field, sourceValue, out convertedValue);
+
+						// Resolution runs in order: the raw cell value, then the mapping's
+						// default, then the user mapping, then the domain mapping. Each step runs
+						// only while the previous conversion still reports an error.
+						if (!string.IsNullOrEmpty(errorMessage) && mapping != null)
+						{
+							if (string.Equals(mapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
+							{
+								// This default value marks the column as having no fallback, so
+								// the field is left out with no message at all.
+								if (string.Equals(mapping.DefaultValue, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
+								{
+									continue;
+								}
+
+								// The default replaces sourceValue, so the user and domain lookups
+								// that follow search by the default, not by the original cell
+								// text.
+								sourceValue = mapping.DefaultValue.Trim();
+							}
+
+							errorMessage = mm(item, field, sourceValue, out convertedValue);
+						}
+
+						if (!string.IsNullOrEmpty(errorMessage))
+						{
+							if (he != null && he.PermissionsMapping.UsersList.Count > 0)
+							{
+								List<MappingUsers> usersList = he.PermissionsMapping.UsersList;
+
+								string mappedUser = string.Empty;
+
+								foreach (MappingUsers userMapping in usersList)
+								{
+									if (string.Equals(userMapping.Source, sourceValue, StringComparison.InvariantCultureIgnoreCase))
+									{
+										mappedUser = userMapping.Destination;
+										break;
+									}
+								}
+
+								// When no user mapping matches, mappedUser stays empty and the
+								// field is converted as empty; that result then decides whether
+								// the domain step runs.
+								errorMessage = mm(item, field, mappedUser, out convertedValue);
+							}
+						}
+
+						if (!string.IsNullOrEmpty(errorMessage))
+						{
+							// he is replaced by the domain template's settings, so later items see
+							// this object in the user-mapping step.
+							he = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(gn.Lookup.DomainTemplateName, false, true);
+
+							if (he != null && he.PermissionsMapping.DomainsList.Count > 0)
+							{
+								List<MappingDomains> domainsList = he.PermissionsMapping.DomainsList;
+
+								string mappedAccount = string.Empty;
+
+								AccountNameParser accountParser = new AccountNameParser();
+
+								string domainName = accountParser.quDruZ(sourceValue), userName = accountParser.umsqI(sourceValue);
+
+								foreach (MappingDomains domainMapping in domainsList)
+								{
+									if (string.Equals(domainMapping.Source, domainName, StringComparison.InvariantCultureIgnoreCase))
+									{
+										// The destination's form decides the order of the rebuilt
+										// account: the user name is put in front when the
+										// destination contains that separator, otherwise the
+										// domain is.
+										if (domainMapping.Destination.Contains(b.y.Ќ()))
+										{
+											mappedAccount = userName + b.y.aea() + domainMapping.Destination;
+										}
+										else
+										{
+											mappedAccount = domainMapping.Destination + b.y.µ() + userName;
+										}
+
+										break;
+									}
+								}
+
+								errorMessage = mm(item, field, mappedAccount, out convertedValue);
+							}
+						}
+
+						// convertedValue and errorMessage come from the last lookup that was
+						// tried, even when none of them succeeded.
+						yIXDe(field, sourceValue, convertedValue, errorMessage, messages, ref hasMissingRequired);
+					}
+					catch (Exception ex)
+					{
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.aeb(), ex.Message);
+					}
+				}
+
+				if (messages.Length == 0)
+				{
+					return string.Empty;
+				}
+				else
+				{
+					return messages.ToString();
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.aeb(), ex.Message);
+			}
+			finally
+			{
+				gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+			}
+
+			return string.Empty;
+		}
+
+		private string dNslmZ(ListItemData item, string contentTypeName)
+		{
+			string message = "";
+			string fieldValue = "", fieldText = "";
+
+			try
+			{
+				// gu is cleared first, so an unknown or null content type leaves it null; yIXDe
+				// then treats every field as part of the content type.
+				gu = null;
+
+				if (contentTypeName != null)
+				{
+					foreach (ContentTypeDefinition contentType in gr.__nbdad10256f4eaa36bf307de3())
+					{
+						if (string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, CultureInfo.InvariantCulture) == 0)
+						{
+							gu = contentType;
+							// A name match whose id does not have the expected prefix still sets
+							// gu, so field checks use it, but no values are written and a message
+							// is returned.
+							if (gu.xRXJGZ.StartsWith(b.y.adr(), StringComparison.InvariantCultureIgnoreCase))
+							{
+								gs.bbi.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+
+								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.d6vDpZ(), fieldValue);
+
+								gs.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+
+								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.d6vDpZ(), fieldValue);
+								break;
+							}
+							else
+							{
+								message = string.Format(b.y.ads(), contentTypeName);
+								break;
+							}
+						}
+					}
+
+					// Set only when no content type with this name was found; a prefix mismatch
+					// has already produced its own message.
+					if (gu == null)
+					{
+						message = string.Format(b.y.adt(), contentTypeName);
+					}
+				}
+
+				return message;
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.adu(), ex.Message);
+			}
+
+			return "";
+		}
+
+		private void mu(ItemReference reference)
+		{
+			qnBPAZ = string.Empty;
+			AXP7rZ = string.Empty;
+
+			try
+			{
+				if (reference != null)
+				{
+					qnBPAZ = reference.__nc70b9b68fafe49b265fd7b7b().ToString();
+					AXP7rZ = reference.__n44743630dc4ac83e8f128480().ToString();
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ado(), b.y.adq(), ex.Message);
+			}
+		}
+
+		private void PfXV6Z(ItemDataBase itemData, FieldDefinition field, string sourceValue, out string convertedValue)
+		{
+			convertedValue = null;
+
+			try
+			{
+				// The exact runtime type is compared, so a subclass of either type matches neither
+				// branch and convertedValue stays null.
+				if (typeof(ListItemData).Equals(((object)itemData).GetType()))
+				{
+					ListItemData listItem = null;
+					listItem = (ListItemData)((object)itemData);
+					mm(listItem, field, sourceValue, out convertedValue);
+					listItem = null;
+				}
+				else if (typeof(DocumentItemData).Equals(((object)itemData).GetType()))
+				{
+					DocumentItemData documentItem = null;
+					documentItem = (DocumentItemData)((object)itemData);
+					mm(documentItem, field, sourceValue, out convertedValue);
+					documentItem = null;
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ado(), b.y.adp(), ex.Message);
+			}
+		}
+
+		private void yIXDe(FieldDefinition field, string sourceValue, string convertedValue, string errorMessage, StringBuilder messages, ref bool hasMissingRequired)
+		{
+			bool isContentTypeField = false;
+
+			try
+			{
+				// With no content type every field counts; its own required flag then decides.
+				// With a content type, membership makes the field required.
+				if (gu == null)
+				{
+					isContentTypeField = true;
+				}
+				else
+				{
+					isContentTypeField = gu.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ());
+				}
+
+				// For these two field types, the values are split as multi-values and merged into
+				// gs.bbm without duplicates, trimmed and compared case-insensitively; the empty
+				// check first removes the separator text from the converted value.
+				if ((field.__nb0abfb095c5eae6afe17cf63() == b.y.Є() || field.__nb0abfb095c5eae6afe17cf63() == b.y.Ѕ()) && gs.bbm.ContainsKey(field))
+				{
+					StringCollection existingValues = gs.bbm[field];
+
+					string[] values = RpcText.SplitRpcMultiValueString(sourceValue);
+
+					foreach (string value in values)
+					{
+						if (!string.IsNullOrEmpty(value.Trim()) && !HNcDK(existingValues, value))
+						{
+							existingValues.Add(value.Trim());
+						}
+					}
+
+					if (isContentTypeField)
+					{
+						bool isRequired = (gu == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
+
+						// A field with a non-empty rtMrnZ value is never reported as missing.
+						if (isRequired && field.rtMrnZ() == string.Empty && convertedValue.Replace(b.y.adj(), "").Trim() == string.Empty)
+						{
+							hasMissingRequired = true;
+							messages.AppendLine(b.y.adk() + field.ytPx1Z() + b.y.adl());
+						}
+					}
+				}
+				else
+				{
+					string fieldType = field.__nb0abfb095c5eae6afe17cf63();
+
+					// Fields of these two types are never checked for missing values.
+					if (fieldType != b.y.adm() && fieldType != b.y.л())
+					{
+						if (isContentTypeField)
+						{
+							bool isRequired = (gu == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
+
+							if (isRequired && field.rtMrnZ() == string.Empty && convertedValue == string.Empty)
+							{
+								hasMissingRequired = true;
+								messages.AppendLine(b.y.adk() + field.ytPx1Z() + b.y.adl());
+							}
+						}
+					}
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.adn(), ex.Message);
+			}
+			finally
+			{
+				// The conversion error is appended in finally, so it is kept even when the checks
+				// above throw; a blank line separates it from earlier messages.
+				if (errorMessage != string.Empty)
+				{
+					if (messages.Length != 0)
+					{
+						messages.AppendLine();
+					}
+
+					messages.AppendLine(errorMessage);
+				}
+			}
+		}
+
+		private void rZnm3Z(string contentTypeKey, ContentTypeSource source)
+		{
+			if (!gs.zDm7vZ.ContainsKey(contentTypeKey))
+			{
+				gs.zDm7vZ.Add(contentTypeKey, source);
+			}
+		}
+
+		private bool HNcDK(StringCollection values, string value)
+		{
+			bool found = false;
+			value = value.Trim();
+
+			foreach (string existing in values)
+			{
+				if (string.Compare(existing.Trim(), value, true, CultureInfo.InvariantCulture) == 0)
+				{
+					found = true;
+					break;
+				}
+			}
+
+			return found;
+		}
+
+		private string mv(string status, bool ignoreDraft)
+		{
+			string message = "";
+			try
+			{
+				// Pending is the default; Draft replaces it unless ignoreDraft is set. A
+				// recognised status overrides both, and an unrecognised one keeps the default and
+				// returns a message.
+				iu = SPContentApprovalStatusType.Pending;
+				if (!ignoreDraft && gr.__n1c5b1d8e326d96069b1abf1a())
+				{
+					iu = SPContentApprovalStatusType.Draft;
+				}
+
+				if (status != null)
+				{
+					if (string.Compare(b.y.adb(), status.Trim(), true, CultureInfo.InvariantCulture) == 0)
+					{
+						iu = SPContentApprovalStatusType.Approved;
+					}
+					else if (string.Compare(b.y.adc(), status.Trim(), true, CultureInfo.InvariantCulture) == 0)
+					{
+						iu = SPContentApprovalStatusType.Denied;
+					}
+					else if (string.Compare(b.y.ade(), status.Trim(), true, CultureInfo.InvariantCulture) == 0)
+					{
+						iu = SPContentApprovalStatusType.Pending;
+					}
+					else if (string.Compare(b.y.adf(), status.Trim(), true, CultureInfo.InvariantCulture) == 0)
+					{
+						iu = SPContentApprovalStatusType.Draft;
+					}
+					else if (string.Compare(b.y.adg(), status.Trim(), true, CultureInfo.InvariantCulture) == 0)
+					{
+						iu = SPContentApprovalStatusType.Scheduled;
+					}
+					else
+					{
+						message = string.Format(b.y.adh(), status);
+					}
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.adi(), ex.Message);
+			}
+
+			return message;
+		}
+
+		private bool yVWHu
+		{
+			get
+			{
+				// True only when warnings must not be ignored and ubryP is set.
+				if (!gn.Metadata.DoesContinueWithWarnings)
+				{
+					if (ubryP)
+					{
+						return true;
+					}
+				}
+
+				return false;
+			}
+		}
+
+		private SPMetadataUpdateDetails mx(DocumentItemData item)
+		{
+			SPMetadataUpdateDetails details = null;
+
+			try
+			{
+				details = new SPMetadataUpdateDetails();
+
+				details.UpdateType = SPMetadataUpdateType.UpdateNone;
+				details.SuppressVersion = gn.FileOptions.VersionSuppressRequired;
+				details.AllowUnsafeUpdates = gn.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
+
+				if (gt != null && gt.bbs)
+				{
+					// Status option 5 turns off the approval update even when the list supports
+					// it.
+					if (gr.__ne8c9393ff2519c6b3e0ef511() && gn.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
+					{
+						details.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
+						details.ApprovalStatusType = iu;
+						details.Comment = iv;
+					}
+
+					if (gn.Metadata.ImportFileCreatedDate || gn.Metadata.ImportFileModifiedDate)
+					{
+						details.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
+
+						if (gn.Metadata.ImportFileCreatedDate)
+						{
+							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
+
+							// MinValue means there is no UTC value, so the local date is sent and
+							// marked as Local.
+							if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
+							{
+								details.CreatedKind = DocKITListManagement12.DateTimeKind.Local;
+								details.Created = YU5yFZ;
+							}
+							else
+							{
+								details.CreatedKind = DocKITListManagement12.DateTimeKind.Utc;
+								details.Created = l1yHZ;
+							}
+						}
+
+						if (gn.Metadata.ImportFileModifiedDate)
+						{
+							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
+
+							if (hq.CompareTo(DateTime.MinValue) == 0)
+							{
+								details.ModifiedKind = DocKITListManagement12.DateTimeKind.Local;
+								details.Modified = hp;
+							}
+							else
+							{
+								details.ModifiedKind = DocKITListManagement12.DateTimeKind.Utc;
+								details.Modified = hq;
+							}
+						}
+					}
+
+					// The user update is requested when either account differs from the marker
+					// value. When neither import option is set, the else branch still picks
+					// LastModifiedBy; both accounts are always passed.
+					if (hy != b.y.acc() || hz != b.y.acc())
+					{
+						details.UpdateType |= SPMetadataUpdateType.UpdateSystemUsers;
+
+						if (gn.Metadata.ImportFileCreatedBy && gn.Metadata.ImportFileModifiedBy)
+						{
+							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
+						}
+						else if (gn.Metadata.ImportFileCreatedBy)
+						{
+							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
+						}
+						else
+						{
+							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateLastModifiedBy;
+						}
+
+						details.CreatedBy = hy;
+						details.ModifiedBy = hz;
+					}
+				}
+			}
+			catch (Exception ex)
+			{
+				// details is assigned before anything can throw, so on failure the object is
+				// returned with no updates requested.
+				details.UpdateType = SPMetadataUpdateType.UpdateNone;
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.acg(), new object[] { b.y.ada(), ex.Message });
+			}
+
+			return details;
+		}
+
+		private bool my(DocumentItemData item)
+		{
+			bool updated = true;
+			SPMetadataUpdateDetails details = null;
+
+			try
+			{
+				details = new SPMetadataUpdateDetails();
+
+				details.UpdateType = SPMetadataUpdateType.UpdateNone;
+				// Unlike mx, the version is always suppressed here, whatever the file options say.
+				details.SuppressVersion = true;
+				details.AllowUnsafeUpdates = gn.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
+
+				if (gt != null && gt.bbs)
+				{
+					if (gr.__ne8c9393ff2519c6b3e0ef511() && gn.Metadata.FileContentApprovalStatus != (MetadataContentApprovalStatusOptions)5)
+					{
+						details.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
+						details.ApprovalStatusType = iu;
+						details.Comment = iv;
+					}
+
+					if (gn.Metadata.ImportFileCreatedDate || gn.Metadata.ImportFileModifiedDate)
+					{
+						details.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
+
+						if (gn.Metadata.ImportFileCreatedDate)
+						{
+							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
+
+							if (l1yHZ.CompareTo(DateTime.MinValue) == 0)
+							{
+								details.CreatedKind = DocKITListManagement12.DateTimeKind.Local;
+								details.Created = YU5yFZ;
+							}
+							else
+							{
+								details.CreatedKind = DocKITListManagement12.DateTimeKind.Utc;
+								details.Created = l1yHZ;
+							}
+						}
+
+						if (gn.Metadata.ImportFileModifiedDate)
+						{
+							details.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
+
+							if (hq.CompareTo(DateTime.MinValue) == 0)
+							{
+								details.ModifiedKind = DocKITListManagement12.DateTimeKind.Local;
+								details.Modified = hp;
+							}
+							else
+							{
+								details.ModifiedKind = DocKITListManagement12.DateTimeKind.Utc;
+								details.Modified = hq;
+							}
+						}
+					}
+
+					if (hy != b.y.acc() || hz != b.y.acc())
+					{
+						details.UpdateType |= SPMetadataUpdateType.UpdateSystemUsers;
+						if (gn.Metadata.ImportFileCreatedBy && gn.Metadata.ImportFileModifiedBy)
+						{
+							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
+						}
+						else if (gn.Metadata.ImportFileCreatedBy)
+						{
+							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
+						}
+						else
+						{
+							details.SystemUserUpdateType = SPSystemUserUpdateType.UpdateLastModifiedBy;
+						}
+
+						details.CreatedBy = hy;
+						details.ModifiedBy = hz;
+					}
+
+					if (details.UpdateType != SPMetadataUpdateType.UpdateNone)
+					{
+						// Nothing is sent when no update was requested, and the method then
+						// returns true; it returns false only when gt.LoCwbZ fails or an exception
+						// is caught.
+						updated = gt.LoCwbZ(item, details);
+					}
+				}
+			}
+			catch (Exception ex)
+			{
+				updated = false;
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.acg(), new object[] { b.y.ada(), ex.Message });
+			}
+
+			return updated;
+		}
+	}
+}

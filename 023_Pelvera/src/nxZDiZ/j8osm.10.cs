@@ -1,0 +1,1142 @@
+using System;
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.Data;
+using System.Globalization;
+using System.IO;
+using System.Net;
+using System.Text;
+using System.Xml;
+
+namespace nxZDiZ
+{   
+    /// <summary>
+    /// Defines the information and methods required for processing a single item in a task.
+    /// </summary>
+    public partial class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    {
+        /// <summary>
+        /// Copies the field values of the item into the row used for rule evaluation
+        /// </summary>
+        private void pjszUZ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b e)
+        {
+            // Parsed date value; it stays DateTime.MinValue until a date field parses.
+            DateTime tempDate = DateTime.MinValue;
+
+            // Values are copied only when one of the two rules is in use, because the row exists
+            // only to be matched by DataTable.Select in lh and li.
+            if (ge || ZISES)
+            {
+                try
+                {
+                    if (XDP31 != null)
+                    {
+                        // One row is created and reused for every item. Each mapped field
+                        // overwrites its own column, so a column that no field writes keeps the
+                        // value from the previous item.
+                        if (qFzLeZ == null)
+                        {
+                            qFzLeZ = XDP31.NewRow();
+                        }
+
+                        // When the item has no values, the row is left as it was and the item name
+                        // is logged instead.
+                        if (e.TqrxlZ() != null)
+                        {
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 f in fq.__nec6e1c77fb34b500939e1aa0())
+                            {
+                                if (f.q4CKF())
+                                {
+                                    // Fields whose name equals u.xn() are never copied.
+                                    if (f.d6vDpZ() != u.xn())
+                                    {
+                                        if (f.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                        {
+                                            // The text is read as UTC with the invariant culture.
+                                            // It is then moved back by fq.b3xyB() minutes and cut
+                                            // to a short date string in the current culture. For
+                                            // example, 2020-03-01T00:30:00Z with a value of 60
+                                            // gives 2020-02-29 23:30, which is stored as the date
+                                            // 29 Feb.
+                                            if (DateTime.TryParse(e.TqrxlZ()[f.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
+                                                            out tempDate))
+                                            {
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = (tempDate.AddMinutes(-fq.b3xyB())).ToShortDateString();
+                                            }
+                                            else
+                                            {
+                                                // An unparseable or empty date is stored as
+                                                // DateTime.MinValue, so a rule compares against the
+                                                // minimum date rather than failing.
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = DateTime.MinValue;
+                                            }
+                                        }
+                                        else if (f.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                        {
+                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
+                                            {
+                                                // The text is parsed as a double in the current
+                                                // culture and then rounded to an int.
+                                                // Convert.ToInt32 rounds halves to even, so "2.5"
+                                                // becomes 2 and "3.5" becomes 4. A value outside the
+                                                // int range throws and ends the copy for this item.
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = Convert.ToInt32(double.Parse(e.TqrxlZ()[f.d6vDpZ()].ToString()));
+                                            }
+                                            else
+                                            {
+                                                // An empty number is stored as 0, so a rule cannot
+                                                // tell an empty value from a real zero.
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = 0;
+                                            }
+                                        }
+                                        else if (f.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                        {
+                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
+                                            {
+                                                // This is parsed with the current culture, so the
+                                                // decimal separator of the machine applies.
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.TqrxlZ()[f.d6vDpZ()].ToString());
+                                            }
+                                            else
+                                            {
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = 0d;
+                                            }
+                                        }
+                                        else if (f.__nb0abfb095c5eae6afe17cf63() == u.xt())
+                                        {
+                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
+                                            {
+                                                // The text is compared exactly, case included, with
+                                                // u.vr(). Anything else, except empty, maps to
+                                                // u.xv().
+                                                if (e.TqrxlZ()[f.d6vDpZ()].ToString() == u.vr())
+                                                {
+                                                    qFzLeZ[f.d6vDpZ() + u.xp()] = u.xu();
+                                                }
+                                                else
+                                                {
+                                                    qFzLeZ[f.d6vDpZ() + u.xp()] = u.xv();
+                                                }
+                                            }
+                                            else
+                                            {
+                                                // An empty value becomes an empty string here, not a
+                                                // false value.
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = "";
+                                            }
+                                        }
+                                        else
+                                        {
+                                            // Other field types are copied as their text.
+                                            qFzLeZ[f.d6vDpZ() + u.xp()] = e.TqrxlZ()[f.d6vDpZ()].ToString();
+                                        }
+                                    }
+                                }
+                            }
+                        }
+                        else
+                        {
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xw(), e.__na125081a0ea7a5c88b26f709(), u.xx());
+                        }
+                    }
+                }
+                catch (Exception ex)
+                {
+                    // Any failure, such as a missing column or a null value, stops the copy at
+                    // that field. Columns filled earlier keep this item's values and the rest keep
+                    // the previous item's.
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xw(), (e.__na125081a0ea7a5c88b26f709() + u.vz() + ex.Message));
+                }
+            }
+        }
+
+        /// <summary>
+        /// Evaluates the update or delete rule against the values of the current item
+        /// </summary>
+        private MetadataRuleValidationResult lh(out string message)
+        {
+            MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
+            message = "";
+
+            if (XDP31 != null)
+            {
+                try
+                {
+                    // The table always holds at most this one row. Select therefore returns one
+                    // row exactly when the current item meets the expression.
+                    XDP31.Rows.Clear();
+                    if (qFzLeZ != null)
+                    {
+                        XDP31.Rows.Add(qFzLeZ);
+                        // The row is marked unchanged after it is added to the table.
+                        qFzLeZ.AcceptChanges();
+                    }
+                    if (ZLQ3L == u.º())
+                    {
+                        // An action value of 0 is treated the same as UpdateAll.
+                        if((gc == 0) || (gc == ItemActionOptions.UpdateAll))
+                        {
+                            // An empty rule leaves the result at ErrorOccurred, not Satisfied.
+                            if (gg != string.Empty)
+                            {
+
+                                DataRow[] drs = XDP31.Select(gg);
+
+                                if (drs != null && drs.Length == 1)
+                                {
+                                    result = MetadataRuleValidationResult.Satisfied;
+                                }
+                                else
+                                {
+                                    result = MetadataRuleValidationResult.NotSatisfied;
+                                }
+                            }
+                           
+                        }
+                        else if (gc == ItemActionOptions.Delete)
+                        {
+                            if (NcQwL != string.Empty)
+                            {
+                                DataRow[] drs = XDP31.Select(NcQwL);
+
+                                if (drs != null && drs.Length == 1)
+                                {
+                                    result = MetadataRuleValidationResult.Satisfied;
+                                }
+                                else
+                                {
+                                    result = MetadataRuleValidationResult.NotSatisfied;
+                                }
+                            }
+
+                           
+                        }
+                    }
+                    else
+                    {
+                        if (gg != string.Empty)
+                        {
+                            DataRow[] drs;
+                            // When qyHdm is set, the expression in xG2kgZ is evaluated instead.
+                            // The guard above still checks only gg.
+                            if (qyHdm)
+                            {
+                                drs = XDP31.Select(xG2kgZ);
+                            }
+                            else
+                            {
+                                drs = XDP31.Select(gg);
+                            }
+
+                            if (drs != null && drs.Length == 1)
+                            {
+                                result = MetadataRuleValidationResult.Satisfied;
+                            }
+                            else
+                            {
+                                result = MetadataRuleValidationResult.NotSatisfied;
+                            }
+                        }
+
+                    }
+                }
+                catch (Exception ex)
+                {
+                    // An invalid filter expression or a type mismatch in Select is reported as
+                    // ErrorOccurred, with its message returned to the caller.
+                    result = MetadataRuleValidationResult.ErrorOccurred;
+                    message = (u.xk() + ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xm(), ex.Message, gg);
+                }
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Evaluates only the delete rule against the values of the current item
+        /// </summary>
+        private MetadataRuleValidationResult li(out string message)
+        {
+            MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
+            message = "";
+
+            if (XDP31 != null)
+            {
+                try
+                {
+                    XDP31.Rows.Clear();
+                    if (qFzLeZ != null)
+                    {
+                        XDP31.Rows.Add(qFzLeZ);
+                        qFzLeZ.AcceptChanges();
+                    }
+                    // The delete rule is evaluated only in this mode. In any other mode the method
+                    // returns ErrorOccurred.
+                    if (ZLQ3L == u.º())
+                    {
+                        if (NcQwL != string.Empty)
+                        {
+                            DataRow[] drs = XDP31.Select(NcQwL);
+
+                            if (drs != null && drs.Length == 1)
+                            {
+                                result = MetadataRuleValidationResult.Satisfied;
+                            }
+                            else
+                            {
+                                result = MetadataRuleValidationResult.NotSatisfied;
+                            }
+                        }
+
+
+                    }
+                }
+                catch (Exception ex)
+                {
+                    result = MetadataRuleValidationResult.ErrorOccurred;
+                    message = (u.xk() + ex.Message);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xl(), ex.Message, gg);
+                }
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Finds the library field that matches the given destination field name
+        /// </summary>
+        private __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 lj(string destinationField)
+        {
+            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 cabField = null;
+
+            try
+            {
+                if (fq != null)
+                {
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 item in fq.__nec6e1c77fb34b500939e1aa0())
+                    {
+                        try
+                        {
+                            // There are two matches, both ignoring case: the field name against
+                            // the trimmed destination, or the name with u.xg() replaced by u.xh()
+                            // against the destination as given. The first matching field wins.
+                            if ((String.Compare(item.ytPx1Z(), destinationField.Trim(), true, CultureInfo.InvariantCulture) == 0) ||
+                                (String.Compare(item.ytPx1Z().Replace(u.xg(), u.xh()), destinationField, true, CultureInfo.InvariantCulture) == 0))
+                            {
+                                cabField = item;
+                                break;
+                            }
+
+                        }
+                        catch (Exception exx)
+                        {
+                            // A failure on one field is logged and the search goes on with the
+                            // next field.
+                            cabField = null;
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.xi(), u.xj(), exx.Message);
+                        }
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                cabField = null;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.xi(), ex.Message);
+            }
+            return cabField;
+        }
+
+        /// <summary>
+        /// Event source used to report the progress of the task
+        /// </summary>
+        public __nd696e69bc17857f94b8e2375.mjAlQ TaskRunnerEventSource
+        {
+            get
+            {
+                return C2TRfZ;
+            }
+        }
+
+        /// <summary>
+        /// Result of the export process
+        /// </summary>
+        public Pelvera.DocKIT.AllList.Updating.Schema.ExportProcessResult awr
+        {
+            get
+            {
+                return go;
+            }
+        }
+
+        /// <summary>
+        /// Creates the activity log folder and the progress, failure and problematic item files
+        /// </summary>
+        /// <returns></returns>
+        public bool CreateTaskActivityPersistance(string activityLogPath)
+        {
+            bool result = false;
+            try
+            {
+                // The folder path and the dn path are both built from the given log path by
+                // appending fixed suffixes.
+                vnGfXZ = activityLogPath + u.wv();
+                dn = activityLogPath + u.ww();
+                
+                if (!Directory.Exists(vnGfXZ))
+                {
+                    Directory.CreateDirectory(vnGfXZ);
+                }
+
+                string delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                // An empty configured delimiter falls back to u.Β(). The same fallback is repeated
+                // wherever a line is written.
+                if (delimiter == string.Empty)
+                {
+                    delimiter = u.Β();
+                }
+
+                // The file is overwritten, not appended, and written as UTF-16. The header has
+                // eight columns, in the same order as the values written in ZmeCY and YvqDpZ.
+                gj = new StreamWriter(vnGfXZ + u.wx(), false, Encoding.Unicode);
+                gj.WriteLine((jDxyR.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xa())
+                            + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xc())));
+                gj.Flush();
+
+                gk = new StreamWriter(vnGfXZ + u.xd(), false, Encoding.Unicode);
+                gk.WriteLine((jDxyR.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xa())
+                               + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xc())));
+                gk.Flush();
+
+                // The problematic items file gets no header here. Its header depends on the row's
+                // columns and is written by lq on the first row.
+                gl = new StreamWriter(vnGfXZ + u.xe(), false, Encoding.Unicode);
+                
+                // This marks that the problematic file header is still pending.
+                gn = true;
+                gl.Flush();
+                result = true;
+            }
+            catch (Exception ex)
+            {
+                result = false;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.xf(), ex.Message);
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Flushes and closes the activity files and releases the resources of the task.
+        /// </summary>
+        /// <returns></returns>
+        public bool CloseTaskActivityPersistance()
+        {
+            // There are no null checks. Calling this before a successful
+            // CreateTaskActivityPersistance, or calling it twice, throws NullReferenceException.
+            gj.Flush();
+            gj.Close();
+            gj.Dispose();
+            gj = null;
+
+            gk.Flush();
+            gk.Close();
+            gk.Dispose();
+            gk = null;
+
+            gl.Flush();
+            gl.Close();
+            gl.Dispose();
+            gl = null;
+
+            ZKG82Z = null;
+            S7Jev.Dispose();
+            S7Jev = null;
+
+            go.Dispose();
+            go = null;
+
+            return true;
+        }
+
+        /// <summary>
+        /// False once the same error has occurred 1000 times in a row, otherwise true.
+        /// </summary>
+        public bool aws
+        {
+            get
+            {
+                if (gr == bWxRE)
+                {
+                    // L5xk8Z is 0 at the first occurrence of an error and goes up by one on each
+                    // repeat. So this turns false on the 1001st consecutive occurrence of the same
+                    // error.
+                    if (L5xk8Z >= 1000)
+                    {
+                        return false;
+                    }
+                    else
+                    {
+                        return true;
+                    }
+                }
+                else
+                {
+                    return true;
+                }
+
+            }
+        }
+
+        /// <summary>
+        /// Counts how often the same error has occurred in a row.
+        /// </summary>
+        public void sLX8l()
+        {
+            try
+            {
+                // Only errors listed in fl.ErrorNumbers are counted, and only while
+                // fl.Metadata.CountAsError holds. Any other result restarts the count at this
+                // error.
+                if (fl.ErrorNumbers.Contains(bWxRE))
+                {
+                    if (gr == bWxRE && fl.Metadata.CountAsError)
+                    {
+                        L5xk8Z++;
+                    }
+                    else
+                    {
+                        L5xk8Z = 0;
+                        gr = bWxRE;
+                    }
+                }
+                else
+                {
+                    L5xk8Z = 0;
+                    gr = bWxRE;
+                }
+
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wu(), ex.Message);
+            }
+        }
+
+        public bool awt
+        {
+            get
+            {
+                return gm;
+            }
+        }
+
+        /// <summary>
+        /// Total number of docs
+        /// </summary>
+        public double awu
+        {
+            get
+            {
+                return hcWduZ;
+            }
+            set
+            {
+                hcWduZ = value;
+            }
+        }
+
+        /// <summary>
+        /// Processed docs; also updates the progress percentage
+        /// </summary>
+        public double awv
+        {
+            get
+            {
+                return gs;
+            }
+            set
+            {
+                gs = value;
+                try
+                {
+                    // The ratio is rounded to two places before it is scaled. For example, 37 of
+                    // 120 gives 0.3083, then 0.31, then 31.
+                    if ((awv >= 0) && (awv <= awu) && (awu > 0))
+                    {
+                        j1TU1Z = (int)(Math.Round(awv / awu, 2) * 100);
+                    }
+                    else
+                    {
+                        // A zero total, a negative count, or a count above the total is reported
+                        // as 100 percent.
+                        j1TU1Z = 100;
+                    }
+                }
+                catch (Exception)
+                {
+                    j1TU1Z = 0;
+                }
+            }
+        }
+
+        /// <summary>
+        /// Writes the result of the current item to the progress file and records it as failed when it did not succeed.
+        /// </summary>
+        private void ZmeCY()
+        {
+            try
+            {
+                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                if (Delimiter == string.Empty)
+                {
+                    Delimiter = u.Β();
+                }
+
+                if (gj != null)
+                {
+                    gj.WriteLine(u.wq(), Delimiter, jDxyR.__nf9f807550aebec68990221df.sfiqp(hb), jDxyR.__nf9f807550aebec68990221df.sfiqp(gz),
+                        jDxyR.__nf9f807550aebec68990221df.sfiqp(hd), jDxyR.__nf9f807550aebec68990221df.sfiqp(bWxRE), jDxyR.__nf9f807550aebec68990221df.sfiqp(xmw2z),  
+                        jDxyR.__nf9f807550aebec68990221df.sfiqp(ha), jDxyR.__nf9f807550aebec68990221df.sfiqp(he), jDxyR.__nf9f807550aebec68990221df.sfiqp(hf));
+                    gj.Flush();
+
+                    // A negative result code or any message text counts as a failure. Such an item
+                    // is written to both the progress file and the failure file.
+                    if ((bWxRE < 0) || (xmw2z != string.Empty))
+                    {
+                        HFGYp++;
+                        MUwWw++;
+
+                        YvqDpZ();
+
+                        lw();
+
+                        sLX8l();
+                    }
+
+                    // The state is reset so that the next item starts as Incomplete.
+                    zU60U = j8osm.UpdateResult.Incomplete;
+
+                    ha = u.ws();
+                    lx();
+
+                    // The message and remark are cleared after the line is written so they do not
+                    // carry over to the next item.
+                    ha = string.Empty;
+                    xmw2z = string.Empty;
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wt(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Writes the result of the current item to the failure file
+        /// </summary>
+        private void YvqDpZ()
+        {
+            try
+            {
+                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                if (Delimiter == string.Empty)
+                {
+                    Delimiter = u.Β();
+                }
+
+                if (gk != null)
+                {
+                    gk.WriteLine(u.wq(), Delimiter, jDxyR.__nf9f807550aebec68990221df.sfiqp(hb), jDxyR.__nf9f807550aebec68990221df.sfiqp(gz),
+                        jDxyR.__nf9f807550aebec68990221df.sfiqp(hd), jDxyR.__nf9f807550aebec68990221df.sfiqp(bWxRE), jDxyR.__nf9f807550aebec68990221df.sfiqp(xmw2z), 
+                        jDxyR.__nf9f807550aebec68990221df.sfiqp(ha), jDxyR.__nf9f807550aebec68990221df.sfiqp(he), jDxyR.__nf9f807550aebec68990221df.sfiqp(hf));
+                    gk.Flush();
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wr(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Writes a problematic row and its exception message to the problematic items file; the column header is written once
+        /// </summary>
+        /// <param name="dr"></param>
+        /// <param name="exceptionMsg"></param>
+        private void lq(DataRow dr, string exceptionMsg)
+        {
+            try
+            {
+                string Delimiter = __nd696e69bc17857f94b8e2375.MVAtg.__n7ad174279e48c03a8958ff8e();
+                if (Delimiter == string.Empty)
+                {
+                    Delimiter = u.Β();
+                }
+
+                if (gl != null && dr != null)
+                {
+                    // The header is taken from the first problematic row's table. Later rows are
+                    // written in that column order, so every row is assumed to come from tables
+                    // with the same columns.
+                    if (gn)
+                    {
+                        foreach (DataColumn dc in dr.Table.Columns)
+                        {
+                            gl.Write(jDxyR.__nf9f807550aebec68990221df.sfiqp(dc.ColumnName) + Delimiter);
+                        }
+                        gl.WriteLine(jDxyR.__nf9f807550aebec68990221df.sfiqp(u.Ы()));
+
+                        gn = false;
+                    }
+
+                    foreach (DataColumn dc in dr.Table.Columns)
+                    {
+                        gl.Write(jDxyR.__nf9f807550aebec68990221df.sfiqp(dr[dc]) + Delimiter);
+                    }
+
+                    // The exception message fills the last column, under the u.Ы() header.
+                    gl.WriteLine(jDxyR.__nf9f807550aebec68990221df.sfiqp(exceptionMsg));
+                    gl.Flush();
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wp(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Resets the counters and the state of the current item.
+        /// </summary>
+        private void lr()
+        {
+            SYKVk = 0d;
+            hg = 0d;
+            VQ4KzZ = 0;
+            WgTMFZ = 0;
+            hh = 0;
+            hi = 0;
+            hj = 0;
+            hk = 0;
+            hl = 0;
+            W6a8KZ = 0;
+            hm = 0;
+            hn = 0;
+            ho = 0;
+            HFGYp = 0;
+            zU60U = j8osm.UpdateResult.Incomplete;
+            xmw2z = "";
+            ha = "";
+            // The start time of the item is taken from local time.
+            hb = DateTime.Now;
+        }
+
+        /// <summary>
+        /// Calculate percentage of the progress done and report it.
+        /// </summary>
+        private void eaBt()
+        {
+            string activity = "";
+            try
+            {
+                if (hr)
+                {
+                    // Overall progress equals the completed share plus this step's percentage
+                    // divided by hq. For example, with NEChGZ 2, hp 25, j1TU1Z 50 and hq 4, the
+                    // result is 62.5, which is reported as 62.
+                    Wu0LBZ = NEChGZ * hp + (j1TU1Z / (double)hq);
+                }
+                activity = XPmaEZ;
+                C2TRfZ.__nb394c3d17d2110ec285b16dc(gy, activity, gz, j1TU1Z, (int)Wu0LBZ);
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.wn(), u.wo(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Sets the location and the name of the given item for use in columns and rule evaluation. 
+        /// </summary>
+        private void ls(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb e)
+        {
+            if (e != null)
+            {
+                try
+                {
+                    he = string.Empty;
+                    hf = string.Empty;
+
+                    // The check uses the exact runtime type, so derived types fall through all
+                    // branches and leave the location and name empty.
+                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(e.GetType()))
+                    {
+                        __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a sitem = e as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                        // The library's own root item takes its location, name and hd from fq
+                        // instead of from item values.
+                        if (sitem.Equals(fq.__n146b601a6eddf6b8feebfbba()))
+                        {
+                            he = fq.KsvQaZ().__n35486bd99d56c30be7b46863();
+                            hf = fq.BYp5WZ();
+                            hd = fq.__nb51a80b70327edd44be69cbd().ToString();
+                        }
+                        else
+                        {
+                            he = sitem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+
+                            // gb names the field used as the display name. When it is empty or
+                            // yields no text, RpBinZ() is used. A null gb makes Trim throw, which
+                            // is caught and logged below.
+                            if (!string.IsNullOrEmpty(gb.Trim()))
+                            {
+                                hf = sitem.TqrxlZ() != null ? sitem.TqrxlZ()[gb].ToString() : string.Empty;
+                            }
+
+                            if (string.IsNullOrEmpty(hf))
+                            {
+                                hf = sitem.RpBinZ();
+                            }
+                        }
+                    }
+                    else if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(e.GetType()))
+                    {
+                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a ditem = e as __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
+
+                        he = ditem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+
+                        if (!string.IsNullOrEmpty(gb.Trim()))
+                        {
+                            hf = ditem.TqrxlZ() != null ? ditem.TqrxlZ()[gb].ToString() : string.Empty;
+                        }
+
+                        if (string.IsNullOrEmpty(hf))
+                        {
+                            hf = ditem.RpBinZ();
+                        }
+
+                    }
+                    else if (typeof(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b).Equals(e.GetType()))
+                    {
+                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b oitem = e as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+
+                        he = oitem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+
+                        if (!string.IsNullOrEmpty(gb.Trim()))
+                        {
+                            hf = oitem.TqrxlZ() != null ? oitem.TqrxlZ()[gb].ToString() : string.Empty;
+                        }
+
+                        if (string.IsNullOrEmpty(hf))
+                        {
+                            hf = oitem.RpBinZ();
+                        }
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.wl(), ex.Message, gb);
+                }
+            }
+            else
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.wl(), u.wm());
+                he = string.Empty;
+                hf = string.Empty;
+            }
+        }
+        
+        /// <summary>
+        /// Library settings of the task
+        /// </summary>
+        public Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings aww { get { return KBiSCZ; } }
+
+        /// <summary>
+        /// Create empty library settings
+        /// </summary>
+        private void lt()
+        {
+            // The table fields below point into the new dataset, so they must be refreshed
+            // whenever KBiSCZ is replaced.
+            KBiSCZ = new Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings();
+
+            gt = KBiSCZ.ExportLibraryPair;
+            Q1G7D = KBiSCZ.Library;
+            UwP4Y = KBiSCZ.AssociatedField;
+            lOsF0Z = KBiSCZ.ContentType;
+            gu = KBiSCZ.LibraryColumn;
+            gv = KBiSCZ.ExternalContentType;
+        }
+
+        /// <summary>
+        /// Updates the field definitions of the list with the collected values through the list web service
+        /// </summary>
+        private void zXsbXZ(eVnf1Z e, ICredentials cred)
+        {
+            Pelvera.DocKIT.AllList.Updating.ListManagement.Lists listWebService = null;
+            XmlDocument xDoc = null;
+            XmlNode updates = null;
+
+            try
+            {
+                // Nothing is sent when there are no fields with collected values.
+                if ((e != null) && (e.awe.Keys.Count > 0))
+                {
+                    listWebService = new Pelvera.DocKIT.AllList.Updating.ListManagement.Lists();
+                    listWebService.Url = e.avz.KsvQaZ().__n35486bd99d56c30be7b46863() + u.vt();
+                    listWebService.Credentials = cred;
+
+                    xDoc = new System.Xml.XmlDocument();
+                    updates = xDoc.CreateNode(System.Xml.XmlNodeType.Element, u.vu(), "");
+                    StringBuilder batch = new StringBuilder();
+
+                    // Method IDs in the batch start at 1 and increase only for fields that pass
+                    // the check below.
+                    int id = 1;
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 fieldItem in e.awe.Keys)
+                    {
+                        if (fieldItem.__needd011ebe1309f823169751())
+                        {
+                            StringCollection stringCollection = e.awe[fieldItem];
+                            batch.Append((u.vv() + (id++) + u.vw()));
+                            XmlElement field = fieldItem.Vkdgi();
+                            batch.Append(u.vx());
+
+
+                            foreach (XmlAttribute attribute in field.Attributes)
+                            {
+                                // Every existing attribute of the field is copied, with its value
+                                // escaped, so the update keeps the current definition and only
+                                // changes the listed values.
+                                batch.Append((attribute.Name + u.vy()
+                                    + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(attribute.Value) + u.vz()));
+                            }
+
+                            batch.Append(u.wa());
+                            batch.Append(u.wb());
+                            foreach (string _new in stringCollection)
+                            {
+                                // The new values are HTML-encoded because they are placed inside
+                                // the XML batch text.
+                                batch.Append(u.wc() + System.Web.HttpUtility.HtmlEncode(_new) + u.wd());
+                            }
+
+                            batch.Append(u.we());
+                            XmlElement oldValues = field[u.wf()];
+
+                            if (oldValues != null)
+                            {
+                                batch.Append((u.wg() + System.Web.HttpUtility.HtmlEncode(oldValues.InnerText) + u.wh()));
+                            }
+
+                            batch.Append(u.wi());
+                            batch.Append(u.wj());
+                        }
+                    }
+
+                    // No call is made when no field passed the check.
+                    if (batch.Length > 0)
+                    {
+
+                        updates.InnerXml = batch.ToString();
+                        listWebService.UpdateList(e.avz.__n75d6f53eed260574c386292f().ToString(), null, null, updates, null, e.avz.__nb51a80b70327edd44be69cbd().ToString());
+                    }
+                }
+            }
+            catch (System.Web.Services.Protocols.SoapException soapEx)
+            {
+                // For SOAP faults the server's detail text is logged when present, because it
+                // carries the actual reason.
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.wk(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message);
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.wk(), ex.Message);
+            }
+            finally
+            {
+                if (listWebService != null)
+                {
+                    listWebService.Dispose();
+                    listWebService = null;
+                }
+
+                xDoc = null;
+                updates = null;
+            }
+        }
+
+        /// <summary>
+        /// Records a failed rule for the given source as the result of an item
+        /// </summary>
+        /// <param name="sourceString"></param>
+        /// <param name="col"></param>
+        /// <param name="rulefailedString"></param>
+        private void A0qkz(string sourceString, string col, string rulefailedString)
+        {
+            // The value -5 is negative, so ZmeCY always treats this as a failure and writes it to
+            // the failure file.
+            bWxRE = -5;
+            hb = DateTime.Now;
+            hc = u.vr();
+
+            gz = sourceString;
+            hd = "";
+
+            xmw2z = "";
+
+            // When no rule text is given, a default message is built from the column name.
+            if (rulefailedString == string.Empty)
+            {
+                ha = string.Format(u.vs(), col);
+            }
+            else
+            {
+                ha = rulefailedString;
+            }
+
+            ZmeCY();
+        }
+
+        /// <summary>
+        /// Adds the library to the library settings if it is not available
+        /// </summary>
+        private void lu(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 e)
+        {
+
+            Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow librowItem = null;
+            try
+            {
+                // The lookup goes by primary key, the library name, so each library is added only
+                // once.
+                librowItem = Q1G7D.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow;
+
+                if (librowItem == null)
+                {
+                    librowItem = Q1G7D.AddLibraryRow(e.__na125081a0ea7a5c88b26f709(), e.__n9adad7cd7c18e76640cc5020(),
+                        e.__ne8c9393ff2519c6b3e0ef511(), e.rlHaW(), e.__n1c5b1d8e326d96069b1abf1a(), e.__n44743630dc4ac83e8f128480().ToString(), e.gZyGOZ(), awl);
+
+                    bool isfirstItem = true;
+                    foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 rc in e.__nbdad10256f4eaa36bf307de3())
+                    {
+                        // Only the first content type in the library's order is passed true.
+                        lOsF0Z.AddContentTypeRow(librowItem, rc.__ne4a280d20f0fb19bff4121a7, isfirstItem);
+                        isfirstItem = false;
+                    }
+
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in e.__nec6e1c77fb34b500939e1aa0())
+                    {
+                        // Only fields that pass q4CKF() are recorded as library columns, which is
+                        // the same filter pjszUZ uses.
+                        if (field.q4CKF())
+                        {
+                            gu.AddLibraryColumnRow(librowItem, field.ytPx1Z(), field.__nb0abfb095c5eae6afe17cf63(), true, field.__nebf296fcac8fda7c76028b0c());
+                        }
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.vq(), e.__na125081a0ea7a5c88b26f709(), ex.Message);
+            }
+            finally
+            {
+                // Changes are accepted even when adding failed part way, so partly added rows stay
+                // in the settings.
+                Q1G7D.AcceptChanges();
+                lOsF0Z.AcceptChanges();
+                librowItem = null;
+            }
+        }
+
+        /// <summary>
+        /// Adds the export library pair with its associated fields and external content types if it is not available.
+        /// </summary>
+        private void FgEbh(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 e)
+        {
+
+            Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow exLibRow = null;
+            try
+            {
+                exLibRow = gt.Rows.Find(new object[] { e.__na125081a0ea7a5c88b26f709() }) as Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.ExportLibraryPairRow;
+                if (exLibRow == null)
+                {
+                    // The current remark is stored at creation. It is overwritten below after the
+                    // mapping loop.
+                    exLibRow = gt.AddExportLibraryPairRow(e.__na125081a0ea7a5c88b26f709(), ha);
+
+                    // The library row is added only together with a new pair.
+                    lu(e);
+
+                    if (fp != null)
+                    {
+                        foreach (DataColumn item in fp.lzLcFZ.Keys)
+                        {
+                            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 cabitem = null;
+                            try
+                            {
+                                cabitem = fp.lzLcFZ[item];
+                                if (cabitem != null)
+                                {
+                                    UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), cabitem.ytPx1Z(), cabitem.__nb0abfb095c5eae6afe17cf63(), true, cabitem.__nebf296fcac8fda7c76028b0c(), 1);
+                                }
+                                else
+                                {
+                                    // Unmapped columns named u.vo() or u.vp() are skipped without
+                                    // a failure record.
+                                    if ((String.Compare(u.vo(), item.ColumnName, true, CultureInfo.InvariantCulture) == 0) || (String.Compare(u.vp(), item.ColumnName, true, CultureInfo.InvariantCulture) == 0))
+                                    {
+                                        continue;
+                                    }
+
+                                    // This logs a failed rule item and overwrites bWxRE, gz, hd,
+                                    // ha and xmw2z for the current item.
+                                    A0qkz(e.__na125081a0ea7a5c88b26f709(), item.ColumnName, "");
+                                    UwP4Y.AddAssociatedFieldRow(exLibRow, item.ColumnName, u.vn(), "", "", false, false, 1);
+                                }
+
+                            }
+                            catch (Exception exx)
+                            {
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.vq(), exx.Message);
+                            }
+                            finally
+                            {
+                                UwP4Y.AcceptChanges();
+                            }
+
+                        }
+                    }
+
+
+                }
+
+                if (exLibRow != null)
+                {
+                    // The remark is set from ha, which after the loop holds the last failure text
+                    // or the text ZmeCY left.
+                    exLibRow.Remarks = ha;
+                    exLibRow.AcceptChanges();
+
+                    if (fp != null)
+                    {
+                        // External content types are added on every call, including when the pair
+                        // already existed.
+                        foreach (KeyValuePair<string, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource> cts in fp.zDm7vZ)
+                        {
+                            gv.AddExternalContentTypeRow(exLibRow, cts.Key, (int)cts.Value);
+                        }
+                    }
+
+                    gv.AcceptChanges();
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.vq(), ex.Message);
+            }
+            finally
+            {
+                gt.AcceptChanges();
+                exLibRow = null;
+            }
+        }
+    }
+}

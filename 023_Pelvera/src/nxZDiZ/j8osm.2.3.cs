@@ -1,0 +1,1098 @@
+using System;
+using System.Data;
+using Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;
+using Pelvera.DocKIT.AllList.Updating.Model.FileOptions;
+using Pelvera.DocKIT.Controls;
+using Pelvera.SharePoint.Remoting;
+using __n9571a7e38acef1757c493517;
+using __na20a411797ef57c2117596ae;
+
+namespace nxZDiZ
+{
+    public partial class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    {
+        /// <summary>
+        /// Applies source metadata to a file in a fixed order: content type, row columns, dates,
+        /// authors, approval status, check-in comment, mapped columns, lookup columns. A Delete
+        /// action stops after the first stage and applies none of the later steps.
+        /// </summary>
+        private void ApplyMetadata(__n39ffb7a14bf91d51421f087a file, string key)
+        {
+            // The rows may be null or empty when the key has no match in the source. Every read of
+            // rows[0] below is guarded by a length check or by eb and fe.
+            DataRow[] rows = ik(key);
+
+            // ee is set by HandleExistingFile once the existing-file decision has been made. So
+            // this reset runs only when that decision has not run yet for this file.
+            if (file.__ncaf97de34d89f8a7e0b0c006() && !ee)
+            {
+                // The reset applies only when the user chose to overwrite, either for existing
+                // files or for files checked out by others. With any other option the current
+                // state is kept.
+                if (fl.FileOptions.Option == ExistingFileSettingsOptions.Overwrite ||
+                    fl.FileOptions.UserCheckedOutAction == CheckedOutUserOptions.Overwrite)
+                {
+                    file.__nbcc0a91c7bd58cc4d081c7cc();
+                }
+            }
+
+            // Only this branch calls R18Bs with the matched row. The branch below records the row
+            // but skips that call.
+            if (ZLQ3L == u.ua())
+            {
+                if (rows != null && rows.Length != 0)
+                {
+                    eb = true;
+                    fe = rows[0];
+                    R18Bs(fe);
+                }
+                // Both branches pass the same arguments with a final false. Keep the two calls
+                // identical so that each mode sees the same state.
+                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                lg(file);
+            }
+            else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
+            {
+                if (rows != null && rows.Length != 0)
+                {
+                    eb = true;
+                    fe = rows[0];
+                }
+                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                lg(file);
+            }
+
+            if (gc == ItemActionOptions.Delete)
+            {
+                return;
+            }
+
+            // In this mode the settings already in fl are used as they stand. In other modes dv's
+            // settings are first copied into fl, and the step is skipped when dv is null.
+            if (fl.__n092b58ae8835945738faf618() == u.º())
+            {
+                Hd6Am(file);
+            }
+            else if (dv != null)
+            {
+                fl.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
+                fl.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
+                Hd6Am(file);
+            }
+
+            // PZzPXZ runs only when a source row was matched. Its result replaces LzuhVZ instead
+            // of appending to it, so messages gathered earlier are lost here.
+            if (eb && fe != null)
+            {
+                LzuhVZ = PZzPXZ(file, fe, out ea);
+                // ubryP only ever goes from false to true in this method, so a later empty result
+                // cannot clear an earlier warning.
+                ubryP = ubryP || LzuhVZ != string.Empty;
+            }
+
+            if (ZLQ3L == u.º())
+            {
+                jp(file);
+            }
+            else if (dv != null)
+            {
+                fl.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
+                fl.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
+                fl.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
+                fl.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
+                fl.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
+                fl.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
+                jp(file);
+            }
+
+            if (ZLQ3L == u.º())
+            {
+                jq(file);
+            }
+            else if (dv != null)
+            {
+                fl.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
+                fl.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
+                fl.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
+                fl.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
+                fl.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
+                fl.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
+                jq(file);
+            }
+
+            // itg8QZ holds the approval-status error text. It is cleared first so that only errors
+            // from this pass are reported later.
+            itg8QZ = "";
+            if (ZLQ3L == u.º())
+            {
+                itg8QZ = jw(true);
+            }
+            else if (dv != null)
+            {
+                itg8QZ = jw(true);
+                fl.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
+                fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
+                fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
+                fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
+            }
+
+            // The status is resolved from settings only when jw found no error. Otherwise ff and
+            // fg keep their earlier values.
+            if (itg8QZ == "")
+            {
+                switch (fl.Metadata.FileContentApprovalStatus)
+                {
+                    case ContentApprovalStatusOptions.Default:
+                        itg8QZ = "";
+                        ff = SPContentApprovalStatusType.Pending;
+                        fg = "";
+                        break;
+                    case ContentApprovalStatusOptions.MapFromColumn:
+                        if (rows != null && rows.Length != 0)
+                        {
+                            // If the configured column is missing from the source table, an error
+                            // naming the column is built instead of reading the row. A blank
+                            // column name can therefore end up in the message.
+                            if (ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            {
+                                itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                            }
+                            else
+                            {
+                                itg8QZ = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                            }
+                            fg = "";
+                        }
+                        break;
+                    default:
+                        itg8QZ = "";
+                        // Any value other than Default or MapFromColumn is cast straight to
+                        // SPContentApprovalStatusType. The two enums must therefore keep matching
+                        // numeric values.
+                        ff = (SPContentApprovalStatusType)fl.Metadata.FileContentApprovalStatus;
+                        fg = "";
+                        break;
+                }
+
+                // Default forces Pending with an empty comment, so approver comments are evaluated
+                // only for explicit statuses.
+                if (fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                {
+                    switch (fl.Metadata.FileApproverCommentsOption)
+                    {
+                        case ApproverCommentOptions.None:
+                            fg = "";
+                            break;
+                        case ApproverCommentOptions.MapFromColumn:
+                            // If the comment column is missing or no row matched, fg keeps
+                            // whatever the status switch set, which is an empty string in every
+                            // branch that ran.
+                            if (rows != null && rows.Length != 0 && ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            {
+                                fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
+                            }
+                            break;
+                        default:
+                            fg = jx(fl.Metadata.FileContentApprovalStatusComment, true);
+                            break;
+                    }
+                }
+            }
+
+            if (ZLQ3L == u.º())
+            {
+                RNqCc(file);
+            }
+            else if (dv != null)
+            {
+                fl.FileOptions.DefaultCheckInCommentOption = dv.MetadataSettings.CheckInCommentOption;
+                fl.FileOptions.CheckInComments = dv.MetadataSettings.CheckInComments;
+                RNqCc(file);
+            }
+
+            bool hasMappedColumns = false;
+            if (dv != null)
+            {
+                foreach (MappingColumns column in dv.ColumnMapping.Columns)
+                {
+                    // The type match ignores case. Finding one column of this type is enough to
+                    // run B0GnYZ over the whole mapping.
+                    if (string.Equals(column.type, u.acr(), StringComparison.InvariantCultureIgnoreCase))
+                    {
+                        hasMappedColumns = true;
+                        break;
+                    }
+                }
+            }
+
+            if (hasMappedColumns)
+            {
+                // sourceRow stays null when no row matched, so B0GnYZ must accept a null row. The
+                // result is appended, unlike the PZzPXZ result above.
+                DataRow sourceRow = null;
+                if (eb && fe != null)
+                {
+                    sourceRow = rows[0];
+                }
+                LzuhVZ += B0GnYZ(file, sourceRow, out ea);
+                ubryP = ubryP || LzuhVZ != string.Empty;
+            }
+
+            bool hasLookupColumns = false;
+            if (dv != null)
+            {
+                foreach (MappingColumns column in dv.ColumnMapping.Columns)
+                {
+                    if (string.Equals(column.type, u.acs(), StringComparison.InvariantCultureIgnoreCase))
+                    {
+                        hasLookupColumns = true;
+                        break;
+                    }
+                }
+            }
+
+            if (hasLookupColumns)
+            {
+                // Unlike the list-item overload, this call runs even when fe is null. It also
+                // overwrites LzuhVZ, which discards messages from the earlier steps.
+                LzuhVZ = jm(file, fe, out ea);
+                ubryP = ubryP || LzuhVZ != string.Empty;
+            }
+        }
+
+        /// <summary>
+        /// The list-item variant of the file overload. It merges step messages through kp instead
+        /// of overwriting them. On SharePoint Online with a dv, it also writes the approval fields
+        /// directly onto the item.
+        /// </summary>
+        private void ApplyMetadata(__n5b65c8d2f999be42dfda165b item, string key)
+        {
+            string lookupResult = string.Empty;
+            string mappedResult = string.Empty;
+            string rowResult = string.Empty;
+            DataRow[] rows = ik(key);
+
+            // For list items, the reset runs whenever the existing-item decision has not yet run.
+            // No overwrite option is checked here.
+            if (item.__ncaf97de34d89f8a7e0b0c006() && !ee)
+            {
+                item.__nbcc0a91c7bd58cc4d081c7cc();
+            }
+
+            if (ZLQ3L == u.ua())
+            {
+                if (rows != null && rows.Length != 0)
+                {
+                    eb = true;
+                    fe = rows[0];
+                    R18Bs(fe);
+                }
+                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                pjszUZ(item);
+            }
+            else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
+            {
+                if (rows != null && rows.Length != 0)
+                {
+                    eb = true;
+                    fe = rows[0];
+                }
+                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                pjszUZ(item);
+            }
+
+            if (gc == ItemActionOptions.Delete)
+            {
+                return;
+            }
+
+            if (fl.__n092b58ae8835945738faf618() == u.º())
+            {
+                Hd6Am(item, false);
+            }
+            else if (dv != null)
+            {
+                fl.Metadata.FileContentTypeOption = dv.MetadataSettings.FileContentTypeOption;
+                fl.Metadata.FileContentType = dv.MetadataSettings.FileContentType;
+                Hd6Am(item, false);
+            }
+
+            // kp merges the new text into LzuhVZ, so results from every step accumulate. Example:
+            // the row step and the lookup step can both contribute to the same item's message.
+            if (eb && fe != null)
+            {
+                rowResult = PZzPXZ(item, fe, out ea, false);
+                LzuhVZ = kp(LzuhVZ, rowResult);
+                ubryP = ubryP || LzuhVZ != string.Empty;
+            }
+
+            if (ZLQ3L == u.º())
+            {
+                jp(item);
+            }
+            else if (dv != null)
+            {
+                fl.Metadata.ImportFileCreatedDate = dv.MetadataSettings.ImportFileCreatedDate;
+                fl.Metadata.FileCreatedDateOptions = dv.MetadataSettings.FileCreatedDateOptions;
+                fl.Metadata.FileCreatedDate = dv.MetadataSettings.FileCreatedDate;
+                fl.Metadata.ImportFileModifiedDate = dv.MetadataSettings.ImportFileModifiedDate;
+                fl.Metadata.FileModifiedDateOptions = dv.MetadataSettings.FileModifiedDateOptions;
+                fl.Metadata.FileModifiedDate = dv.MetadataSettings.FileModifiedDate;
+                jp(item);
+            }
+
+            if (ZLQ3L == u.º())
+            {
+                jq(item);
+            }
+            else if (dv != null)
+            {
+                fl.Metadata.ImportFileCreatedBy = dv.MetadataSettings.ImportFileCreatedBy;
+                fl.Metadata.FileCreatedByOptions = dv.MetadataSettings.FileCreatedByOptions;
+                fl.Metadata.FileCreatedBy = dv.MetadataSettings.FileCreatedBy;
+                fl.Metadata.ImportFileModifiedBy = dv.MetadataSettings.ImportFileModifiedBy;
+                fl.Metadata.FileModifiedByOptions = dv.MetadataSettings.FileModifiedByOptions;
+                fl.Metadata.FileModifiedBy = dv.MetadataSettings.FileModifiedBy;
+                jq(item);
+            }
+
+            itg8QZ = "";
+            if (ZLQ3L == u.º())
+            {
+                itg8QZ = jw(true);
+            }
+            else if (dv != null)
+            {
+                fl.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
+                fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
+                fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
+                fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
+                // Here jw runs after dv's approval settings are copied into fl. In the file
+                // overload it runs before the copy, so jw sees the previous settings there.
+                itg8QZ = jw(true);
+            }
+
+            // The chain reads the item's site version family. On SharePoint Online with a dv, the
+            // status is resolved again even when jw already reported an error.
+            bool isOnline = item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
+            if (itg8QZ == "" || (isOnline && dv != null))
+            {
+                switch (fl.Metadata.FileContentApprovalStatus)
+                {
+                    case ContentApprovalStatusOptions.Default:
+                        itg8QZ = "";
+                        ff = SPContentApprovalStatusType.Pending;
+                        fg = "";
+                        break;
+                    case ContentApprovalStatusOptions.MapFromColumn:
+                        if (rows != null && rows.Length != 0)
+                        {
+                            if (ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            {
+                                itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                            }
+                            else
+                            {
+                                itg8QZ = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                            }
+                            fg = "";
+                        }
+                        break;
+                    default:
+                        itg8QZ = "";
+                        ff = (SPContentApprovalStatusType)fl.Metadata.FileContentApprovalStatus;
+                        fg = "";
+                        break;
+                }
+
+                if (fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                {
+                    switch (fl.Metadata.FileApproverCommentsOption)
+                    {
+                        case ApproverCommentOptions.None:
+                            fg = "";
+                            break;
+                        case ApproverCommentOptions.MapFromColumn:
+                            if (rows != null && rows.Length != 0 && ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            {
+                                fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
+                            }
+                            break;
+                        default:
+                            fg = jx(fl.Metadata.FileContentApprovalStatusComment, true);
+                            break;
+                    }
+                }
+
+                // The status and comment are written as item fields only when this check on the
+                // item passes and the status is explicit. A Default status leaves the fields
+                // untouched.
+                if (item.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && fl.Metadata.FileContentApprovalStatus != ContentApprovalStatusOptions.Default)
+                {
+                    item.__n0dbb4f2970696647f5a04bd4(u.τ(), ff.ToString());
+                    item.__n0dbb4f2970696647f5a04bd4(u.μ(), fg);
+                }
+            }
+
+            bool hasMappedColumns = false;
+            if (dv != null)
+            {
+                foreach (MappingColumns column in dv.ColumnMapping.Columns)
+                {
+                    if (string.Equals(column.type, u.acr(), StringComparison.InvariantCultureIgnoreCase))
+                    {
+                        hasMappedColumns = true;
+                        break;
+                    }
+                }
+            }
+
+            if (hasMappedColumns)
+            {
+                // fe may be null when no row matched. B0GnYZ receives it as it is.
+                mappedResult = B0GnYZ(item, fe, out ea, false);
+                LzuhVZ = kp(LzuhVZ, mappedResult);
+                ubryP = ubryP || LzuhVZ != string.Empty;
+            }
+
+            bool hasLookupColumns = false;
+            if (dv != null)
+            {
+                foreach (MappingColumns column in dv.ColumnMapping.Columns)
+                {
+                    if (string.Equals(column.type, u.acs(), StringComparison.InvariantCultureIgnoreCase))
+                    {
+                        hasLookupColumns = true;
+                        break;
+                    }
+                }
+            }
+
+            // Unlike the file overload, lookups run only when a source row was matched.
+            if (hasLookupColumns && eb && fe != null)
+            {
+                lookupResult = jm(item, fe, out ea, false);
+                LzuhVZ = kp(LzuhVZ, lookupResult);
+                ubryP = ubryP || LzuhVZ != string.Empty;
+            }
+        }
+
+        /// <summary>
+        /// Appends one message per required, user-visible field that is still empty after metadata
+        /// is applied, and sets ea when any are found. Errors are logged rather than thrown, so a
+        /// failure here never stops the item.
+        /// </summary>
+        private void ReportEmptyRequiredFields(__n5b65c8d2f999be42dfda165b item)
+        {
+            // This makes sure the existing text ends with the separator before more text is added.
+            // That way every field message starts on its own entry.
+            if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(u.acn()))
+            {
+                LzuhVZ += u.aco();
+            }
+
+            // When fw is null there is no field set to check, so nothing is reported. The
+            // separator adjustment above has still run.
+            if (fw == null)
+            {
+                return;
+            }
+
+            try
+            {
+                foreach (__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                {
+                    // A field counts only if it passes q4CKF, is in fw's set, has an empty rtMrnZ
+                    // value, is not already mapped in fp.awf, and is empty on the item. All of
+                    // these conditions must hold.
+                    if (field != null && field.q4CKF() &&
+                        fw.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ()) &&
+                        field.rtMrnZ() == string.Empty &&
+                        !fp.awf.ContainsValue(field) &&
+                        item != null &&
+                        IsFieldValueEmpty(item, field.d6vDpZ()))
+                    {
+                        ea = true;
+                        if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(u.acn()))
+                        {
+                            LzuhVZ += u.acn();
+                        }
+                        // Example: with "A" already recorded and a field titled "Title", the
+                        // result is "A", a separator, then the zh/amt text wrapped around "Title".
+                        LzuhVZ = string.Concat(LzuhVZ, u.zh(), field.ytPx1Z(), u.amt());
+                        ubryP = ubryP || LzuhVZ != string.Empty;
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                PSEsA logger = __n0f2a9dcd9667be9004505617.eWkNW();
+                logger.WriteToLog(u.ui(), u.aoy(), new object[] { u.amv(), ex.Message });
+            }
+        }
+
+        /// <summary>
+        /// Treats a null value, an empty string, or any exception during the read (such as a
+        /// missing field) as empty. A failed read is therefore reported as a missing required
+        /// value.
+        /// </summary>
+        private bool IsFieldValueEmpty(__n5b65c8d2f999be42dfda165b item, string fieldName)
+        {
+            bool isEmpty = true;
+            try
+            {
+                isEmpty = item.TqrxlZ()[fieldName] == null || string.IsNullOrEmpty(item.TqrxlZ()[fieldName].ToString());
+            }
+            catch (Exception ex)
+            {
+                isEmpty = true;
+                __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.aho(), u.ams(), ex.Message);
+            }
+            return isEmpty;
+        }
+
+        /// <summary>
+        /// Runs every check before a file is written. It returns false when the file must be
+        /// skipped, after recording the status code, message and progress; returns true when
+        /// processing continues.
+        /// </summary>
+        private bool PrepareFile(__n39ffb7a14bf91d51421f087a file, string key, double progress)
+        {
+            // The start time and reset state are set first, so each file's timings and messages
+            // start fresh.
+            hb = DateTime.Now;
+            ih();
+            gz = file.__na125081a0ea7a5c88b26f709();
+            ls(file);
+            MtVniZ(file);
+            // ed records whether the file already exists before metadata is applied. hd is set
+            // only in that case.
+            ed = file.__ncaf97de34d89f8a7e0b0c006();
+            if (ed)
+            {
+                hd = file.__nb51a80b70327edd44be69cbd().ToString();
+            }
+            pXiaR();
+            ApplyMetadata(file, key);
+            le();
+            // This must run after ApplyMetadata and le, because it reads the values they have set
+            // on the item.
+            ReportEmptyRequiredFields(file.__n0e1977c003de40bf4804af25());
+
+            // The default stays ErrorOccurred when no rule check runs. The skip branch below
+            // treats that default as a rule error.
+            MetadataRuleValidationResult ruleResult = MetadataRuleValidationResult.ErrorOccurred;
+            string ruleMessage = "";
+            // With no update or delete rule enabled, dy is true and the item always proceeds. With
+            // rules enabled but umLokZ false, dy is false and the item is skipped as an error.
+            if (ge || ZISES)
+            {
+                if (umLokZ)
+                {
+                    ruleResult = lh(out ruleMessage);
+                    if (ruleResult == MetadataRuleValidationResult.Satisfied)
+                    {
+                        // A satisfied rule sets dy only if either setting imports on satisfaction.
+                        // Otherwise dy keeps its prior value.
+                        if (fl.UpdateRuleSettings.ImportIfRuleSatisfied || fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        {
+                            dy = true;
+                        }
+                    }
+                    else if (ruleResult == MetadataRuleValidationResult.NotSatisfied)
+                    {
+                        // Only in this mode does a Delete action consult the delete rule's
+                        // setting. All other cases use the update rule's setting.
+                        if (ZLQ3L == u.º())
+                        {
+                            if (gc == ItemActionOptions.Delete)
+                            {
+                                if (!fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                                {
+                                    dy = true;
+                                }
+                            }
+                            else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                            {
+                                dy = true;
+                            }
+                        }
+                        else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        {
+                            dy = true;
+                        }
+                    }
+                    else if (ruleResult == MetadataRuleValidationResult.ErrorOccurred)
+                    {
+                        dy = false;
+                    }
+                }
+                else
+                {
+                    dy = false;
+                }
+            }
+            else
+            {
+                dy = true;
+            }
+
+            bool isDeleteAction = gc == ItemActionOptions.Delete || gc == ItemActionOptions.DeleteAll;
+            if (!dy)
+            {
+                if (ruleResult == MetadataRuleValidationResult.ErrorOccurred)
+                {
+                    // -704 marks a rule evaluation error. An ordinary unmet rule uses 20 and
+                    // increments the skipped counter hl.
+                    bWxRE = -704;
+                    ha = isDeleteAction ? u.aov() : u.adn();
+                    xmw2z = umLokZ ? ruleMessage : fy;
+                }
+                else
+                {
+                    bWxRE = 20;
+                    ha = isDeleteAction ? u.aow() : u.adp();
+                    hl++;
+                }
+            }
+
+            // Adds a prefix to the warnings when no source row matched but a source table exists.
+            // The prefix differs depending on whether the item will be skipped.
+            if (ubryP && !eb && ooBIY != null)
+            {
+                if (!dy || ea || dz)
+                {
+                    LzuhVZ = kp(u.adq(), LzuhVZ);
+                }
+                else
+                {
+                    LzuhVZ = kp(u.adr(), LzuhVZ);
+                }
+            }
+
+            // dz and ea each append their text to ha. When ha is still empty, they first set -10
+            // with a generic header, so both messages can appear together.
+            if (dz)
+            {
+                if (ha == "")
+                {
+                    bWxRE = -10;
+                    ha = u.ads();
+                }
+                else
+                {
+                    ha += u.aco();
+                }
+                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adt() : u.adu();
+            }
+
+            if (ea)
+            {
+                if (ha == "")
+                {
+                    bWxRE = -10;
+                    ha = u.ads();
+                }
+                else
+                {
+                    ha += u.aco();
+                }
+                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adv() : u.adw();
+            }
+
+            // Blocking warnings set their own header only when no earlier message exists.
+            // Otherwise the earlier status and message are kept.
+            if (HasBlockingWarnings && ha == "")
+            {
+                bWxRE = -10;
+                ha = u.adx();
+                ha += u.aox();
+            }
+
+            // Any skip, error or blocking warning ends processing here. The progress share is
+            // still added, so overall progress reaches its total.
+            if (!dy || dz || ea || HasBlockingWarnings)
+            {
+                if (ubryP)
+                {
+                    // ft guards lw, so it runs at most once while ft stays true.
+                    if (!ft && eb)
+                    {
+                        ft = true;
+                        lw();
+                    }
+                    lq(fe, LzuhVZ);
+                    xmw2z = kp(xmw2z, string.Concat(u.adz(), LzuhVZ));
+                }
+                if (ec)
+                {
+                    if (xmw2z != string.Empty && !xmw2z.EndsWith(u.acn()))
+                    {
+                        xmw2z += u.aco();
+                    }
+                    xmw2z = string.Concat(xmw2z, u.aea(), fd);
+                }
+                if (itg8QZ != "")
+                {
+                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), itg8QZ));
+                }
+                // Progress is added only on this path and in HandleExistingFile. The empty-table
+                // return below does not add it.
+                awv += progress;
+                ZmeCY();
+                eaBt();
+                return false;
+            }
+
+            // In this mode, an empty rNk5c table skips every action except Delete and
+            // DeleteAttachments, with status 20.
+            if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
+                rNk5c != null && rNk5c.Rows.Count <= 0)
+            {
+                bWxRE = 20;
+                ha = u.adx();
+                ha += u.aou();
+                ZmeCY();
+                eaBt();
+                return false;
+            }
+
+            return true;
+        }
+
+        /// <summary>
+        /// Mirrors PrepareFile for list items. It uses ZOFov instead of MtVniZ, passes the item
+        /// itself to the required-field check, and uses different delete-rule error messages.
+        /// </summary>
+        private bool PrepareListItem(__n5b65c8d2f999be42dfda165b item, string key, double progress)
+        {
+            hb = DateTime.Now;
+            ih();
+            gz = item.__na125081a0ea7a5c88b26f709();
+            ls(item);
+            ZOFov(item);
+            ed = item.__ncaf97de34d89f8a7e0b0c006();
+            if (ed)
+            {
+                hd = item.__nb51a80b70327edd44be69cbd().ToString();
+            }
+            pXiaR();
+            ApplyMetadata(item, key);
+            le();
+            ReportEmptyRequiredFields(item);
+
+            MetadataRuleValidationResult ruleResult = MetadataRuleValidationResult.ErrorOccurred;
+            string ruleMessage = "";
+            if (ge || ZISES)
+            {
+                if (umLokZ)
+                {
+                    ruleResult = lh(out ruleMessage);
+                    if (ruleResult == MetadataRuleValidationResult.Satisfied)
+                    {
+                        if (fl.UpdateRuleSettings.ImportIfRuleSatisfied || fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        {
+                            dy = true;
+                        }
+                    }
+                    else if (ruleResult == MetadataRuleValidationResult.NotSatisfied)
+                    {
+                        if (ZLQ3L == u.º())
+                        {
+                            if (gc == ItemActionOptions.Delete)
+                            {
+                                if (!fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                                {
+                                    dy = true;
+                                }
+                            }
+                            else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                            {
+                                dy = true;
+                            }
+                        }
+                        else if (!fl.UpdateRuleSettings.ImportIfRuleSatisfied)
+                        {
+                            dy = true;
+                        }
+                    }
+                    else if (ruleResult == MetadataRuleValidationResult.ErrorOccurred)
+                    {
+                        dy = false;
+                    }
+                }
+                else
+                {
+                    dy = false;
+                }
+            }
+            else
+            {
+                dy = true;
+            }
+
+            bool isDeleteAction = gc == ItemActionOptions.Delete || gc == ItemActionOptions.DeleteAll;
+            if (!dy)
+            {
+                if (ruleResult == MetadataRuleValidationResult.ErrorOccurred)
+                {
+                    bWxRE = -704;
+                    ha = isDeleteAction ? u.adm() : u.adn();
+                    xmw2z = umLokZ ? ruleMessage : fy;
+                }
+                else
+                {
+                    bWxRE = 20;
+                    ha = isDeleteAction ? u.ado() : u.adp();
+                    hl++;
+                }
+            }
+
+            if (ubryP && !eb && ooBIY != null)
+            {
+                if (!dy || ea || dz)
+                {
+                    LzuhVZ = kp(u.adq(), LzuhVZ);
+                }
+                else
+                {
+                    LzuhVZ = kp(u.adr(), LzuhVZ);
+                }
+            }
+
+            if (dz)
+            {
+                if (ha == "")
+                {
+                    bWxRE = -10;
+                    ha = u.ads();
+                }
+                else
+                {
+                    ha += u.aco();
+                }
+                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adt() : u.adu();
+            }
+
+            if (ea)
+            {
+                if (ha == "")
+                {
+                    bWxRE = -10;
+                    ha = u.ads();
+                }
+                else
+                {
+                    ha += u.aco();
+                }
+                ha += (ZLQ3L == u.º() || ZLQ3L == u.ua()) ? u.adv() : u.adw();
+            }
+
+            if (HasBlockingWarnings && ha == "")
+            {
+                bWxRE = -10;
+                ha = u.adx();
+                ha += u.aot();
+            }
+
+            if (!dy || dz || ea || HasBlockingWarnings)
+            {
+                if (ubryP)
+                {
+                    if (!ft && eb)
+                    {
+                        ft = true;
+                        lw();
+                    }
+                    lq(fe, LzuhVZ);
+                    xmw2z = kp(xmw2z, string.Concat(u.adz(), LzuhVZ));
+                }
+                if (ec)
+                {
+                    if (xmw2z != string.Empty && !xmw2z.EndsWith(u.acn()))
+                    {
+                        xmw2z += u.aco();
+                    }
+                    xmw2z = string.Concat(xmw2z, u.aea(), fd);
+                }
+                if (itg8QZ != "")
+                {
+                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), itg8QZ));
+                }
+                awv += progress;
+                ZmeCY();
+                eaBt();
+                return false;
+            }
+
+            if (ZLQ3L == u.º() && gc != ItemActionOptions.Delete && gc != ItemActionOptions.DeleteAttachments &&
+                rNk5c != null && rNk5c.Rows.Count <= 0)
+            {
+                bWxRE = 20;
+                ha = u.adx();
+                ha += u.aou();
+                ZmeCY();
+                eaBt();
+                return false;
+            }
+
+            return true;
+        }
+
+        /// <summary>
+        /// Warnings block the item only when the settings do not allow continuing with warnings.
+        /// </summary>
+        private bool HasBlockingWarnings
+        {
+            get
+            {
+                return !fl.Metadata.DoesContinueWithWarnings && ubryP;
+            }
+        }
+
+        /// <summary>
+        /// Decides how an existing file is handled before writing. It returns false when the file
+        /// must be skipped because of a failed action, with the status and progress recorded. A
+        /// file that does not exist gets status 1 and goes ahead.
+        /// </summary>
+        private bool HandleExistingFile(__n39ffb7a14bf91d51421f087a file, double progress)
+        {
+            if (!file.__ncaf97de34d89f8a7e0b0c006())
+            {
+                ee = true;
+                bWxRE = 1;
+                ha = u.aoh();
+                return true;
+            }
+
+            // The existing-file option is applied only on the first call, since ee is set right
+            // away. Later calls only check in files that are still checked out.
+            if (!ee)
+            {
+                ee = true;
+                switch (fl.FileOptions.Option)
+                {
+                    case ExistingFileSettingsOptions.DontOverwrite:
+                        // DontOverwrite returns true with status 2 and adds the progress share.
+                        // The caller has to use bWxRE to avoid writing the file.
+                        if (file.__ncaf97de34d89f8a7e0b0c006())
+                        {
+                            bWxRE = 2;
+                            awv += progress;
+                            eaBt();
+                            return true;
+                        }
+                        break;
+
+                    case ExistingFileSettingsOptions.Overwrite:
+                        {
+                            string checkedOutMessage = "";
+                            // The checked-out note is built before jh runs. It is used only if jh
+                            // fails, and is then put in front of the existing details.
+                            if (file.__n3a58cf484cbab43c1b6169c8() && file.__nc5d083ef33fc02f11b0e801c().Count > 0 && !je(file))
+                            {
+                                checkedOutMessage = string.Concat(xmw2z, string.Format(u.aom(), file.__n9c8149752d0f8225007932f0()));
+                            }
+                            if (!jh(file))
+                            {
+                                bWxRE = -3;
+                                ha = u.aon();
+                                if (checkedOutMessage != "")
+                                {
+                                    xmw2z = string.Concat(checkedOutMessage, u.aco(), xmw2z);
+                                }
+                                ZmeCY();
+                                awv += progress;
+                                eaBt();
+                                ef = true;
+                                return false;
+                            }
+                            // After a successful overwrite the file counts as new: ed is cleared
+                            // and the status is 3.
+                            file.ResetStatus();
+                            ed = false;
+                            bWxRE = 3;
+                            ha = u.aoo();
+                        }
+                        break;
+
+                    case ExistingFileSettingsOptions.CreateNewVersion:
+                        if (file.__n3a58cf484cbab43c1b6169c8())
+                        {
+                            switch (fl.FileOptions.UserCheckedOutAction)
+                            {
+                                case CheckedOutUserOptions.LeaveAsIs:
+                                    // LeaveAsIs skips the file and counts it in hl. This branch
+                                    // returns false, unlike DontOverwrite.
+                                    if (file.__ncaf97de34d89f8a7e0b0c006())
+                                    {
+                                        bWxRE = 2;
+                                        ha = u.aop();
+                                        hl++;
+                                        ZmeCY();
+                                        awv += progress;
+                                        eaBt();
+                                        return false;
+                                    }
+                                    break;
+                                case CheckedOutUserOptions.Overwrite:
+                                    bWxRE = 3;
+                                    ha = u.aoq();
+                                    break;
+                                case CheckedOutUserOptions.CheckIn:
+                                    if (!jf(file))
+                                    {
+                                        bWxRE = -4;
+                                        ha = u.aor();
+                                        ZmeCY();
+                                        awv += progress;
+                                        eaBt();
+                                        ef = true;
+                                        return false;
+                                    }
+                                    file.ResetStatus();
+                                    bWxRE = 1;
+                                    ha = u.aos();
+                                    break;
+                            }
+                        }
+                        break;
+                }
+                return true;
+            }
+
+            if (file.__n3a58cf484cbab43c1b6169c8())
+            {
+                if (!jf(file))
+                {
+                    bWxRE = -4;
+                    ha = u.aor();
+                    ZmeCY();
+                    awv += progress;
+                    eaBt();
+                    ef = true;
+                    return false;
+                }
+                file.ResetStatus();
+            }
+            bWxRE = 1;
+            ha = u.aos();
+            return true;
+        }
+
+        /// <summary>
+        /// List items have no overwrite options. A missing item is recorded as status 1, and this
+        /// method always returns true.
+        /// </summary>
+        private bool HandleExistingListItem(__n5b65c8d2f999be42dfda165b item, double progress)
+        {
+            if (!item.__ncaf97de34d89f8a7e0b0c006())
+            {
+                ee = true;
+                bWxRE = 1;
+                ha = u.aol();
+            }
+            return true;
+        }
+    }
+}

@@ -1,0 +1,1016 @@
+namespace nxZDiZ
+{
+    using __nd696e69bc17857f94b8e2375;
+    using System;
+    using System.Collections.Generic;
+    using System.Data;
+    using System.Globalization;
+    using System.IO;
+    using System.Net;
+    using System.Text.RegularExpressions;
+    using System.Windows.Forms;
+    using Pelvera.DocKIT.AllList;
+    using Pelvera.DocKIT.AllList.Updating;
+    using Pelvera.DocKIT.AllList.Updating.Model;
+    using Pelvera.Windows.Application.ControlExtensions.HelperComponents;
+    using Pelvera.SharePoint.Remoting.RequestManagement;
+    using Pelvera.Windows.Application.IO;
+    using Pelvera.Windows.Application.Logging;
+    using Pelvera.Windows.Application.Text;
+    using Pelvera.Windows.Application.Usage;
+    using Pelvera.Windows.Application.XmlAccessibility;
+
+    public partial class j8osm : n, C0mct
+    {
+        /// <summary>
+        /// Loads only the current row qFzLeZ into XDP31, then checks whether a row filter matches
+        /// it. Exactly one match gives Satisfied, anything else gives NotSatisfied. ErrorOccurred
+        /// is returned when XDP31 is null, when the mode or action has no filter branch, or when
+        /// the filter throws.
+        /// </summary>
+        private MetadataRuleValidationResult kr(out string message)
+        {
+            MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
+            message = "";
+            if (XDP31 != null)
+            {
+                try
+                {
+                    // The table must hold only this row, otherwise Select could count matches from
+                    // earlier rows.
+                    XDP31.Rows.Clear();
+                    if (qFzLeZ != null)
+                    {
+                        XDP31.Rows.Add(qFzLeZ);
+                        // AcceptChanges leaves the row in the Unchanged state, so the state filter
+                        // that Select uses by default still returns it.
+                        qFzLeZ.AcceptChanges();
+                    }
+                    if (ZLQ3L == b.y.Ћ())
+                    {
+                        if (gz == ItemActionOptions.UpdateAll || gz == ItemActionOptions.UpdateOrCreate)
+                        {
+                            // With an empty filter result stays ErrorOccurred, because no filter
+                            // branch runs.
+                            if (ga != string.Empty)
+                            {
+                                DataRow[] rows = XDP31.Select(ga);
+                                if ((rows != null) && (rows.Length == 1))
+                                {
+                                    result = MetadataRuleValidationResult.Satisfied;
+                                }
+                                else
+                                {
+                                    result = MetadataRuleValidationResult.NotSatisfied;
+                                }
+                            }
+                        }
+                        else if (gz == ItemActionOptions.Delete && NcQwL != string.Empty)
+                        {
+                            DataRow[] rows = XDP31.Select(NcQwL);
+                            if ((rows != null) && (rows.Length == 1))
+                            {
+                                result = MetadataRuleValidationResult.Satisfied;
+                            }
+                            else
+                            {
+                                result = MetadataRuleValidationResult.NotSatisfied;
+                            }
+                        }
+                    }
+                    else
+                    {
+                        if (ga != string.Empty)
+                        {
+                            DataRow[] rows;
+                            // qyHdm picks the alternate expression xG2kgZ, but both choices still
+                            // depend on ga being non-empty.
+                            if (qyHdm)
+                            {
+                                rows = XDP31.Select(xG2kgZ);
+                            }
+                            else
+                            {
+                                rows = XDP31.Select(ga);
+                            }
+                            if ((rows != null) && (rows.Length == 1))
+                            {
+                                result = MetadataRuleValidationResult.Satisfied;
+                            }
+                            else
+                            {
+                                result = MetadataRuleValidationResult.NotSatisfied;
+                            }
+                        }
+                    }
+                }
+                catch (Exception error)
+                {
+                    result = MetadataRuleValidationResult.ErrorOccurred;
+                    message = string.Concat(b.y.ash(), error.Message);
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.asj(), error.Message, ga);
+                }
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Delete-only form of kr. Outside the ZLQ3L == Ћ mode, or when NcQwL is empty, it returns
+        /// ErrorOccurred.
+        /// </summary>
+        private MetadataRuleValidationResult ks(out string message)
+        {
+            MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
+            message = "";
+            if (XDP31 != null)
+            {
+                try
+                {
+                    XDP31.Rows.Clear();
+                    if (qFzLeZ != null)
+                    {
+                        XDP31.Rows.Add(qFzLeZ);
+                        qFzLeZ.AcceptChanges();
+                    }
+
+                    if (ZLQ3L == b.y.Ћ())
+                    {
+                        if (NcQwL != string.Empty)
+                        {
+                            DataRow[] rows = XDP31.Select(NcQwL);
+                            if ((rows != null) && (rows.Length == 1))
+                            {
+                                result = MetadataRuleValidationResult.Satisfied;
+                            }
+                            else
+                            {
+                                result = MetadataRuleValidationResult.NotSatisfied;
+                            }
+                        }
+                    }
+                }
+                catch (Exception error)
+                {
+                    result = MetadataRuleValidationResult.ErrorOccurred;
+                    message = string.Concat(b.y.ash(), error.Message);
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.asi(), error.Message, ga);
+                }
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// All string fields start empty and none are null, because the rest of this file compares
+        /// them with string.Empty and "" without a null check.
+        /// </summary>
+        public j8osm(string UserName, string Password, ICredentials Credentials, SPAuthenticationMode AuthenticationMode) : base(UserName, Password, Credentials, AuthenticationMode)
+        {
+            ga = string.Empty;
+            NcQwL = string.Empty;
+            gb = string.Empty;
+            gc = string.Empty;
+            i1asq = new List<wWY9R>();
+            gd = string.Empty;
+            Eq3w6 = new DataTable();
+            F0Iah = new DataTable();
+            GX4LWZ = string.Empty;
+            IivfM = string.Empty;
+            sLSmRZ = new List<string>();
+            gf = new string[] { b.y.asa(), b.y.asb(), b.y.asc(), b.y.amj(), b.y.asd() };
+            gg = new Regex(b.y.ase(), RegexOptions.IgnoreCase);
+            gh = new char[] { '"', '/', ' ' };
+            gk = string.Empty;
+            gl = string.Empty;
+            aYoSiZ = string.Empty;
+            DHnxq = "";
+            Z4Pz7Z = "";
+            gv = "";
+            gw = "";
+            gx = "";
+            gy = "";
+            aAgrYZ = "";
+            VVec4Z = "";
+            u0tZSZ = "";
+            G9UG9 = "";
+            gz = ItemActionOptions.UpdateOrCreate;
+            ha = FolderDeleteOption.None;
+            yHLRAZ = true;
+            B7msN = string.Empty;
+            rRgYy = string.Empty;
+            umLokZ = true;
+            YU5yFZ = DateTime.Now;
+            l1yHZ = DateTime.MinValue;
+            hp = DateTime.Now;
+            hq = DateTime.MinValue;
+            qPBhn = DateTime.Now;
+            hr = DateTime.MinValue;
+            hs = DateTime.Now;
+            ht = DateTime.MinValue;
+            KUZEz = DateTime.Now;
+            hu = DateTime.MinValue;
+            hv = string.Empty;
+            WEw05 = string.Empty;
+            hw = string.Empty;
+            Rvpqe = string.Empty;
+            hx = string.Empty;
+            hy = b.y.acc();
+            hz = b.y.acc();
+            eKgRG = string.Empty;
+            ia = string.Empty;
+            ib = string.Empty;
+            ic = string.Empty;
+            y0wycZ = string.Empty;
+            BVbw8 = string.Empty;
+            id = string.Empty;
+            t8jNQZ = string.Empty;
+            ie = string.Empty;
+            ig = string.Empty;
+            ih = string.Empty;
+            BP2AZ = string.Empty;
+            PjDBl = string.Empty;
+            qnBPAZ = string.Empty;
+            AXP7rZ = string.Empty;
+            ii = b.y.acc();
+            ij = b.y.acc();
+            ik = string.Empty;
+            Lg3ShZ = string.Empty;
+            il = string.Empty;
+            im = string.Empty;
+            io = string.Empty;
+            ip = string.Empty;
+            LzuhVZ = "";
+            iq = "";
+            itg8QZ = "";
+            RHTEP = "";
+            ir = "";
+            C43qHZ = "";
+            GC4gBZ = "";
+            iu = DocKITListManagement12.SPContentApprovalStatusType.Pending;
+            iv = "";
+            C2TRfZ = new mjAlQ();
+            TBRI1Z = string.Empty;
+            jh = string.Empty;
+            jo = "";
+            jp = "";
+            kg = true;
+            nh();
+            nj();
+            ProductStatisticsManager.CreateInstance();
+        }
+
+        internal override void __nbb30a77463b4d9f9b2dba59f()
+        {
+        }
+
+        internal override bool __n5c1e09783da1c7be7dfb7583()
+        {
+            nf();
+            nk();
+            return true;
+        }
+
+        internal override bool FTcjlZ()
+        {
+            // The mapping settings are rebuilt on every call, so any earlier mapping is replaced.
+            hd = Pelvera.DocKIT.Controls.MappingSettings.__n7c6805c69d6f2747d1d935f8("");
+            hd.MetadataSettings = gn.cy();
+            hd.ColumnMapping = gn.cz();
+            try
+            {
+                if (gn.Lookup.MetadataFile != "")
+                {
+                    aYoSiZ = "";
+
+                    // When the batch file also serves as the lookup file, lb sets kf. In update
+                    // modes kf is read again below, so that value is replaced there.
+                    if (gn.IsBatchFileUsedAsLookupFile)
+                    {
+                        lb(out kf);
+                    }
+                    else
+                    {
+                        la();
+                    }
+                }
+                else
+                {
+                    aYoSiZ = b.y.arw();
+                    n7MJd();
+                }
+            }
+            catch (Exception error)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.arx(), b.y.ary(), error.Message);
+            }
+            try
+            {
+                if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+                {
+                    string tmpMessage = string.Empty;
+                    kf = gn.UpdateItems.GetTotalRowCount(out tmpMessage);
+                    // -1 with a message means the count failed. The exception is caught right
+                    // below, and kf stays -1, so the row loop does not run.
+                    if (kf == -1 && !string.IsNullOrEmpty(tmpMessage))
+                    {
+                        throw new Exception(tmpMessage);
+                    }
+                }
+            }
+            catch (Exception error)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.arx(), b.y.arz(), error.Message);
+            }
+            nk();
+            W1Lgh();
+            // ke starts at -1 and goes up by one each time a row reaches kw, so after the first
+            // completed row it is 0.
+            ke = -1;
+            // kf comes from the lookup or update file and is never checked for zero before this
+            // division, so kf = 0 makes 1.0 / kf positive infinity and the step is Infinity rather
+            // than an exception. Example: kf = 400 gives 0.25 percent per row.
+            NEChGZ = (1.0 / kf) * 100.0;
+            return true;
+        }
+
+        internal override void __nd4f19ef5d6c4534da34a22ef()
+        {
+            string parentListItemFolderPath = string.Empty;
+            string message = string.Empty;
+
+            if (__n5c1e09783da1c7be7dfb7583() && FTcjlZ())
+            {
+                for (int rowIndex = 0; rowIndex < kf; rowIndex++)
+                {
+                    DataRow dr = null;
+
+                    jn = b.y.aiv();
+                    xmw2z = "";
+                    jl = "";
+                    bWxRE = 0;
+
+                    try
+                    {
+                        // In metadata mode dr is only set when the batch file is the lookup.
+                        // Otherwise dr stays null and every row is logged and skipped.
+                        if (ZLQ3L == b.y.aec())
+                        {
+                            if (gn.IsBatchFileUsedAsLookupFile)
+                            {
+                                XPmaEZ = gn.Lookup.MetadataFile;
+                                // Each pass reads a page of a single row at rowIndex, so only one
+                                // row is held in memory at a time.
+                                gn.Lookup.ReadPage(rowIndex, 1, false);
+                                dr = gn.Lookup.bam.Rows[0];
+                            }
+                        }
+                        else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+                        {
+                            XPmaEZ = gn.DestinationSite.TargetLibraryUrl.Trim();
+                            gn.UpdateItems.ReadPage(rowIndex, 1, false);
+                            dr = gn.UpdateItems.bas.Rows[0];
+                        }
+                    }
+                    catch (Exception error)
+                    {
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), error.Message);
+                        dr = null;
+                    }
+
+                    if (dr == null)
+                    {
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqg(), rowIndex.ToString());
+                        continue;
+                    }
+                    // baw being false stops the whole loop, not just this row.
+                    if (!baw)
+                    {
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqh(), rowIndex.ToString());
+                        break;
+                    }
+
+                    kg = false;
+                    ji = rowIndex;
+
+                    rRgYy = string.Empty;
+                    B7msN = string.Empty;
+
+                    if (ZLQ3L == b.y.aec())
+                    {
+                        try
+                        {
+                            gw = gn.Metadata.ReferenceColumn;
+                            aAgrYZ = gn.Metadata.ActionColumn;
+                            u0tZSZ = gn.Metadata.AttachmentColumn;
+                            // The Љ and Ј columns are optional. When a column is absent, its field
+                            // keeps the empty value it was reset to above.
+                            if (dr.Table.Columns.IndexOf(b.y.Љ()) != -1)
+                            {
+                                B7msN = (DBNull.Value.Equals(dr[b.y.Љ()]) ? "" : dr[b.y.Љ()].ToString());
+                            }
+                            if (dr.Table.Columns.IndexOf(b.y.Ј()) != -1)
+                            {
+                                rRgYy = (DBNull.Value.Equals(dr[b.y.Ј()]) ? "" : dr[b.y.Ј()].ToString());
+                            }
+
+                            if (gn.Metadata.ReferenceOption)
+                            {
+                                jp = string.Empty;
+                                if (dr.Table.Columns.IndexOf(gw) != -1)
+                                {
+                                    gx = (DBNull.Value.Equals(dr[gw]) ? "" : dr[gw].ToString());
+                                    jp = gx;
+                                }
+                            }
+                            else
+                            {
+                                gx = "";
+                                jp = "";
+                            }
+
+                            // VVec4Z and G9UG9 are not reset for each row. When the column is
+                            // missing or the option is off, the value from the previous row
+                            // carries over.
+                            if (gn.Metadata.MixedActionOption && dr.Table.Columns.IndexOf(aAgrYZ) != -1)
+                            {
+                                VVec4Z = (DBNull.Value.Equals(dr[aAgrYZ]) ? "" : dr[aAgrYZ].ToString());
+                            }
+                            if (gn.Metadata.AttachmentOption && dr.Table.Columns.IndexOf(u0tZSZ) != -1)
+                            {
+                                G9UG9 = (DBNull.Value.Equals(dr[u0tZSZ]) ? "" : dr[u0tZSZ].ToString());
+                            }
+                        }
+                        catch (Exception error)
+                        {
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqi(), error.Message);
+                        }
+
+                        try
+                        {
+                            if (gn.Metadata.MixedActionOption)
+                            {
+                                // Version suppression is reset on every row, so only the action
+                                // matched by aqt or aqu turns it on for that row alone.
+                                gn.FileOptions.VersionSuppressRequired = false;
+                                // An empty action cell leaves gz unchanged, so the row runs with
+                                // the previous row's action.
+                                if (!string.IsNullOrEmpty(VVec4Z))
+                                {
+                                    if (string.Compare(VVec4Z, b.y.aqj(), true) == 0 || string.Compare(VVec4Z, b.y.aqk(), true) == 0 || string.Compare(VVec4Z, b.y.aql(), true) == 0)
+                                    {
+                                        gz = ItemActionOptions.Update;
+                                    }
+                                    else if (string.Compare(VVec4Z, b.y.aqm(), true) == 0 || string.Compare(VVec4Z, b.y.aqn(), true) == 0)
+                                    {
+                                        gz = ItemActionOptions.UpdateOrCreate;
+                                    }
+                                    else if (string.Compare(VVec4Z, b.y.aqo(), true) == 0 || string.Compare(VVec4Z, b.y.aqp(), true) == 0 || string.Compare(VVec4Z, b.y.aqq(), true) == 0)
+                                    {
+                                        gz = ItemActionOptions.CreateNew;
+                                    }
+                                    else if (string.Compare(VVec4Z, b.y.aqr(), true) == 0 || string.Compare(VVec4Z, b.y.aqs(), true) == 0)
+                                    {
+                                        gz = ItemActionOptions.OverwriteItem;
+                                    }
+                                    else if (string.Compare(VVec4Z, b.y.aqt(), true) == 0 || string.Compare(VVec4Z, b.y.aqu(), true) == 0)
+                                    {
+                                        gz = ItemActionOptions.Update;
+                                        gn.FileOptions.VersionSuppressRequired = true;
+                                    }
+                                    else if (string.Compare(VVec4Z, b.y.aqv(), true) == 0)
+                                    {
+                                        gz = ItemActionOptions.Delete;
+                                    }
+                                    else if (string.Compare(VVec4Z, b.y.aoj(), true) == 0)
+                                    {
+                                        gz = ItemActionOptions.DeleteAttachments;
+                                    }
+                                    else
+                                    {
+                                        gz = ItemActionOptions.None;
+                                    }
+                                }
+                            }
+                            else
+                            {
+                                switch (gn.Metadata.ItemAction)
+                                {
+                                    case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.CreateNew:
+                                        gz = ItemActionOptions.CreateNew;
+                                        break;
+                                    case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.UpdateOrCreate:
+                                        gz = ItemActionOptions.UpdateOrCreate;
+                                        break;
+                                    case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteItem:
+                                        gz = ItemActionOptions.OverwriteItem;
+                                        break;
+                                    case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteVersion:
+                                        gz = ItemActionOptions.Update;
+                                        break;
+                                    case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.Delete:
+                                        gz = ItemActionOptions.Delete;
+                                        break;
+                                    // When the configured action is not mapped, the action falls
+                                    // back to the base action type from VMq8UZ.
+                                    default:
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqw());
+                                        switch (gn.VMq8UZ())
+                                        {
+                                            case BaseActionType.Update:
+                                                gz = ItemActionOptions.Update;
+                                                break;
+                                            case BaseActionType.Delete:
+                                                gz = ItemActionOptions.Delete;
+                                                break;
+                                            default:
+                                                gz = ItemActionOptions.None;
+                                                ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqx());
+                                                break;
+                                        }
+                                        break;
+                                }
+                            }
+                        }
+                        catch (Exception error)
+                        {
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.aqy(), error.Message);
+                        }
+                    }
+                    else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+                    {
+                        // This column is read without the IndexOf check used in metadata mode, so
+                        // the update file must contain it.
+                        VVec4Z = (DBNull.Value.Equals(dr[b.y.aqz()]) ? "" : dr[b.y.aqz()].ToString());
+                        if (VVec4Z == b.y.aqv())
+                        {
+                            // ZISES picks single-item Delete. When it is false, DeleteAll is used.
+                            if (ZISES)
+                            {
+                                gz = ItemActionOptions.Delete;
+                            }
+                            else
+                            {
+                                gz = ItemActionOptions.DeleteAll;
+                            }
+                        }
+                        else
+                        {
+                            gz = ItemActionOptions.UpdateAll;
+                        }
+                    }
+
+                    try
+                    {
+                        if (ZLQ3L == b.y.Ћ())
+                        {
+                            // When the mode is not Ћ, the folder rule comes from gx, the value of
+                            // the reference column. An unrecognised gx falls back to the same
+                            // defaults used when it is empty.
+                            if (gz == ItemActionOptions.Delete || gz == ItemActionOptions.DeleteAll)
+                            {
+                                ha = FolderDeleteOption.DeleteFolderItemsInstantly;
+                            }
+                        }
+                        else
+                        {
+                            if (gz == ItemActionOptions.Delete || gz == ItemActionOptions.DeleteAll)
+                            {
+                                if (gx == b.y.ara())
+                                {
+                                    ha = FolderDeleteOption.DeleteFolderItemsInstantly;
+                                }
+                                else if (gx == b.y.aij())
+                                {
+                                    ha = FolderDeleteOption.DeleteTopLevelItemsOnly;
+                                }
+                                else if (gx == b.y.arb())
+                                {
+                                    ha = FolderDeleteOption.DeleteFolderItems;
+                                }
+                                else if (gx == b.y.arc())
+                                {
+                                    ha = FolderDeleteOption.DeleteItemButKeepFoldersIntact;
+                                }
+                                else
+                                {
+                                    ha = FolderDeleteOption.DeleteFolderItemsInstantly;
+                                }
+                            }
+                            else
+                            {
+                                if (gx == b.y.ara())
+                                {
+                                    gn.FolderOptions.ProcessAllFolders = true;
+                                    gn.FolderOptions.ProcessFolderItems = true;
+                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    gn.FolderOptions.ProcessTopLevelOnly = false;
+                                }
+                                else if (gx == b.y.aij())
+                                {
+                                    gn.FolderOptions.ProcessTopLevelFolderOnly = true;
+                                    gn.FolderOptions.ProcessTopLevelOnly = true;
+                                    gn.FolderOptions.ProcessAllFolders = false;
+                                    gn.FolderOptions.ProcessFolderItems = false;
+                                }
+                                else if (gx == b.y.arb())
+                                {
+                                    gn.FolderOptions.ProcessAllFolders = true;
+                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    gn.FolderOptions.ProcessTopLevelOnly = false;
+                                    gn.FolderOptions.ProcessFolderItems = false;
+                                }
+                                else if (gx == b.y.arc())
+                                {
+                                    gn.FolderOptions.ProcessFolderItems = true;
+                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    gn.FolderOptions.ProcessTopLevelOnly = false;
+                                    gn.FolderOptions.ProcessAllFolders = false;
+                                }
+                                else
+                                {
+                                    gn.FolderOptions.ProcessAllFolders = true;
+                                    gn.FolderOptions.ProcessFolderItems = true;
+                                    gn.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    gn.FolderOptions.ProcessTopLevelOnly = false;
+                                }
+                            }
+                        }
+                    }
+                    catch (Exception error)
+                    {
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.ard(), error.Message);
+                    }
+
+                    try
+                    {
+                        gk = (DBNull.Value.Equals(dr[b.y.abu()]) ? "" : dr[b.y.abu()].ToString());
+                        // gk is normalised by lk before it serves as the path key for this row.
+                        gk = lk(gk);
+                        jo = gk;
+                        jk = gk;
+                        eaBt();
+
+                        // DBNull.Value.Equals on a string is always false here, so only an empty
+                        // path skips the row.
+                        if (DBNull.Value.Equals(gk) || string.IsNullOrEmpty(gk))
+                        {
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.are(), rowIndex.ToString());
+                            continue;
+                        }
+                    }
+                    catch (Exception error)
+                    {
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arf(), error.Message);
+                    }
+
+                    jj = b.y.arh();
+
+                    jk = gk;
+                    jo = gk;
+                    // && binds tighter than ||, so the list is reopened when no list is open yet,
+                    // or when gk differs from the cached path and is not like that path plus the
+                    // ari suffix. Rows under the same parent path reuse the open list gr.
+                    if (parentListItemFolderPath == string.Empty || string.Compare(parentListItemFolderPath, gk, true, CultureInfo.InvariantCulture) != 0
+                        && !StringFormat.IsLike(gk.ToLower(), parentListItemFolderPath.ToLower() + b.y.ari()))
+                    {
+                        message = string.Empty;
+                        try
+                        {
+                            // The previous list is handed to zXsbXZ together with gs and fw before
+                            // it is disposed, so it is still usable during that call and only
+                            // released after it.
+                            if (gr != null)
+                            {
+                                zXsbXZ(gs, fw);
+                                gr.Dispose();
+                                gr = null;
+                            }
+
+                            // Paired with the false call after the try block. Every failure path
+                            // in between leaves by continue, so that false call never runs for
+                            // them.
+                            TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                            eaBt();
+
+                            gm = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(fw, fx(), IpjYiZ, gn.DestinationSite.Provider, null);
+                            gm.__nbe77dc7caabf86a53b982f21(gn.DestinationSite.UseCsomApi);
+                            gr = wcqjtZ(gk, gm, ref message);
+                            // A result of 1 from this call is treated here as unusable. LDJZb
+                            // picks a different field name when it is 1, so the same value changes
+                            // how the field is looked up.
+                            if (gr != null && gr.__n44743630dc4ac83e8f128480() != 1)
+                            {
+                                if (ZLQ3L == b.y.Ћ())
+                                {
+                                    mu(gr);
+                                    jwXnRZ();
+                                    LDJZb();
+                                }
+                                else
+                                {
+                                    // gv is cleared first so JUpVEZ can set it. If it stays empty,
+                                    // jwXnRZ runs as the fallback.
+                                    gv = "";
+                                    mu(gr);
+                                    JUpVEZ();
+                                    if (string.IsNullOrEmpty(gv))
+                                    {
+                                        jwXnRZ();
+                                    }
+                                    LDJZb();
+
+                                    // CreateNew needs no reference field, so the lookup by gw is
+                                    // skipped. RkN6QZ is also kept when it already matches gw, to
+                                    // avoid walking the field collection again.
+                                    if (gz != ItemActionOptions.CreateNew)
+                                    {
+                                        if (RkN6QZ == null || string.Compare(gw, RkN6QZ.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0)
+                                        {
+                                            // In this case the reference option is switched off on
+                                            // the shared settings object gn, so every later row in
+                                            // the batch runs without it.
+                                            if (RkN6QZ != null && RkN6QZ.d6vDpZ() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
+                                            {
+                                                ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arj());
+                                                gn.Metadata.ReferenceOption = false;
+                                            }
+                                            else
+                                            {
+                                                RkN6QZ = kt(gw);
+                                            }
+                                        }
+                                    }
+                                }
+
+                                if (RkN6QZ != null)
+                                {
+                                    // gw and gy are taken from the field that was found, so later
+                                    // rows compare against its real name and not the spelling from
+                                    // the file.
+                                    gw = RkN6QZ.ytPx1Z();
+                                    gy = RkN6QZ.d6vDpZ();
+                                    if (RkN6QZ.__ncf41e033f3c781e2bc94b62d())
+                                    {
+                                        RkN6QZ.__n35d335074b2cd36341ea26db(ft);
+                                    }
+                                }
+                                else
+                                {
+                                    // Without a usable reference field the row is counted as
+                                    // failed with -700 and skipped.
+                                    bWxRE = -700;
+                                    xmw2z = "";
+                                    jl = b.y.ark();
+                                    ju++;
+                                    ZmeCY();
+                                    nk();
+                                    continue;
+                                }
+
+                                CwoPMZ();
+
+                                parentListItemFolderPath = gr.__na125081a0ea7a5c88b26f709();
+                                jo = gr.__na125081a0ea7a5c88b26f709();
+                                FgEbh(gr);
+                                jk = gk;
+                                jn = b.y.aiv();
+                                xmw2z = "";
+                                jl = "";
+                                bWxRE = 0;
+                                XqWYD();
+
+                                nf();
+                            }
+                            else
+                            {
+                                string localMessage = string.IsNullOrEmpty(message) ? b.y.arl() : message;
+                                // Clearing the cached path forces the next row to reopen a list
+                                // instead of reusing one that failed to load.
+                                parentListItemFolderPath = string.Empty;
+                                bWxRE = -700;
+                                xmw2z = localMessage;
+                                jl = b.y.arm();
+                                ju++;
+                                nk();
+                                ZmeCY();
+                                continue;
+                            }
+                        }
+                        catch (Exception error)
+                        {
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arn(), error.Message);
+                            // A failed open also clears the cached path, so the next row does not
+                            // take the failed list as already open.
+                            parentListItemFolderPath = string.Empty;
+                            bWxRE = -700;
+                            xmw2z = error.Message;
+                            jl = b.y.arm();
+                            ju++;
+                            nk();
+                            ZmeCY();
+                            continue;
+                        }
+                        TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    }
+
+                    // ku locates the target for gk within the open list gr and sets js to its
+                    // object type.
+                    jr = ku(gk, dr, ref js);
+
+                    if (jr == null)
+                    {
+                        if (ZLQ3L == b.y.Ћ())
+                        {
+                            // Clearing the cached path here means the next row opens its list
+                            // again even if it shares this row's path.
+                            parentListItemFolderPath = string.Empty;
+                            bWxRE = -700;
+                            xmw2z = b.y.aro();
+                            jl = b.y.arp();
+                            ju++;
+                            ZmeCY();
+                            continue;
+                        }
+                        else if (gz == ItemActionOptions.CreateNew || gz == ItemActionOptions.UpdateOrCreate || gz == ItemActionOptions.OverwriteItem || bax)
+                        {
+                            string tmpFileDirectory = string.Empty;
+                            // When the directory value equals the separator µ, the directory part
+                            // is taken by cutting off the root prefix from gk. Otherwise it is
+                            // built from the list's own base plus the rest of gk after the cached
+                            // folder path.
+                            if (string.Equals(gr.__n3a21fcf66279c01ec0056d00(), b.y.µ(), StringComparison.InvariantCultureIgnoreCase))
+                            {
+                                tmpFileDirectory = gk.Substring(gr.KsvQaZ().__n35486bd99d56c30be7b46863().Length);
+                            }
+                            else
+                            {
+                                gr.__na125081a0ea7a5c88b26f709();
+                                tmpFileDirectory = gr.__nd6920f26fbc576f9aa67dc63() + gk.Substring(gr.__na125081a0ea7a5c88b26f709().Length);
+                            }
+                            // A trailing separator is cut off at its last occurrence, so a path
+                            // ending in µ loses only that final separator.
+                            if (tmpFileDirectory.EndsWith(b.y.µ()))
+                            {
+                                tmpFileDirectory = tmpFileDirectory.Substring(0, tmpFileDirectory.LastIndexOf(b.y.µ()));
+                            }
+
+                            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a newList = gr.Ifpm9(tmpFileDirectory);
+                            // A missing folder is only created when the CreateUnavailableFolders
+                            // option is on. If ky cannot create it, the row gets -2 and the handle
+                            // is disposed before the loop moves on.
+                            if (!newList.__ncaf97de34d89f8a7e0b0c006() && gn.FolderOptions.CreateUnavailableFolders)
+                            {
+                                if (!ky(ref newList))
+                                {
+                                    bWxRE = -2;
+                                    xmw2z = b.y.arq();
+                                    jl = b.y.aqa();
+                                    ZmeCY();
+                                    newList.Dispose();
+                                    newList = null;
+                                    continue;
+                                }
+                                // The new folder becomes the target of this row and is also kept
+                                // in ge.
+                                ge = newList;
+                                x1MoG = RemoteObjectType.List;
+                                jr = newList;
+                                js = RemoteObjectType.List;
+                            }
+                        }
+                    }
+
+                    // Metadata mode needs a target object. Update mode with a null jr has already
+                    // left the row above.
+                    if (ZLQ3L == b.y.aec() && jr == null)
+                    {
+                        bWxRE = -2;
+                        xmw2z = b.y.aro();
+                        jl = b.y.arr();
+                        ZmeCY();
+                        continue;
+                    }
+
+                    if (kw(jr, js))
+                    {
+                        try
+                        {
+                            // UpdateResult.None with HFGYp above zero is reported with the same
+                            // status text as CouldntContinue.
+                            if (zU60U == UpdateResult.Complete || zU60U == UpdateResult.None)
+                            {
+                                if (HFGYp > 0 && zU60U == UpdateResult.None)
+                                {
+                                    jl = b.y.bcb();
+                                }
+                                else
+                                {
+                                    jl = b.y.ars();
+                                }
+                            }
+                            else if (zU60U == UpdateResult.CouldntContinue)
+                            {
+                                jl = b.y.bcb();
+                            }
+                            else if (zU60U == UpdateResult.InCompleteByEvalLimit)
+                            {
+                                jl = b.y.art();
+                            }
+                            else if (zU60U == UpdateResult.InCompleteByCancellation)
+                            {
+                                jl = b.y.aru();
+                            }
+
+                            kg = true;
+                            j1TU1Z = 100;
+                            ke = (ke + 1);
+                            eaBt();
+                            nk();
+                            // Eval-limit and cancellation results stop the whole batch, not just
+                            // this row.
+                            if (zU60U == UpdateResult.InCompleteByEvalLimit || zU60U == UpdateResult.InCompleteByCancellation)
+                            {
+                                break;
+                            }
+                        }
+                        catch (Exception error)
+                        {
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arv(), error.Message);
+                        }
+                    }
+                }
+            }
+
+            // gkzB2Z runs even when initialisation fails and no row is processed.
+            gkzB2Z();
+        }
+
+        /// <summary>
+        /// Picks the field to match on. A result of 1 from the list call selects the adw field.
+        /// Otherwise К is tried first, then aqd. RkN6QZ is null when nothing is found or the lookup
+        /// throws.
+        /// </summary>
+        private void LDJZb()
+        {
+            try
+            {
+                RkN6QZ = null;
+                if (gr.__n44743630dc4ac83e8f128480() == 1)
+                {
+                    RkN6QZ = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.adw());
+                }
+                else
+                {
+                    RkN6QZ = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.К());
+                    if (RkN6QZ == null)
+                    {
+                        RkN6QZ = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.aqd());
+                    }
+                }
+            }
+            catch (Exception error)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqe(), error.Message);
+            }
+        }
+
+        /// <summary>
+        /// Matches by trimmed name, ignoring case, or by the name with Ќ replaced by Ў. The second
+        /// comparison does not trim fieldName. Returns the first match, or null when none matches
+        /// or the lookup throws.
+        /// </summary>
+        private __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 kt(string fieldName)
+        {
+            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 foundField = null;
+            try
+            {
+                if (gr != null)
+                {
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in gr.__nec6e1c77fb34b500939e1aa0())
+                    {
+                        try
+                        {
+                            if (string.Compare(field.ytPx1Z(), fieldName.Trim(), true, CultureInfo.InvariantCulture) == 0 || string.Compare(field.ytPx1Z().Replace(b.y.Ќ(), b.y.Ў()), fieldName, true, CultureInfo.InvariantCulture) == 0)
+                            {
+                                foundField = field;
+                                break;
+                            }
+                        }
+                        catch (Exception error)
+                        {
+                            // A throw while comparing one field logs it and moves on to the next
+                            // field.
+                            foundField = null;
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.asf(), b.y.asg(), error.Message);
+                        }
+                    }
+                }
+            }
+            catch (Exception error)
+            {
+                foundField = null;
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.asf(), error.Message);
+            }
+            return foundField;
+        }
+    }
+}

@@ -1,0 +1,852 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Text;
+
+namespace nxZDiZ
+{
+    /// <summary>
+    /// Applies the values of a data row to the fields of an existing item.
+    /// </summary>
+    public class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    {
+        private string BuildFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        {
+            var messages = new System.Text.StringBuilder();
+            hasErrors = false;
+
+            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            string value;
+            Pelvera.DocKIT.Controls.MappingColumns mapping = null;
+            string resultValue = string.Empty;
+            try
+            {
+                // The kind is switched to Local for the whole pass and put back to Utc in the
+                // finally block, so it is restored even when a column or the whole loop throws.
+                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+
+                foreach (DataColumn column in fp.awb)
+                {
+                    field = null;
+                    try
+                    {
+                        field = fp.lzLcFZ[column];
+                        // A column is skipped when it has no field, when the field matches one of
+                        // the fixed names checked here, when its field was already filled by an
+                        // earlier column, or when jl excludes it. With several columns bound to
+                        // one field, only the first one in fp.awb is written. When ZLQ3L equals
+                        // u.ua(), only columns listed in fm are used.
+                        if (field == null || string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fm.Contains(column))
+                        {
+                            continue;
+                        }
+                        // The field is recorded before its value is applied, so it counts as
+                        // processed even if every attempt below fails.
+                        processedFields.Add(field);
+
+                        value = string.Empty;
+                        mapping = null;
+                        if (ZLQ3L == u.ua())
+                        {
+                            // With MappingOption 0 and a row column of the same name, the raw cell
+                            // is used as it is and is not trimmed. Every other case goes through
+                            // the column mappings.
+                            if (this.ooBIY.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            {
+                                value = row[column.ColumnName].ToString();
+                            }
+                            else
+                            {
+                                foreach (Pelvera.DocKIT.Controls.MappingColumns columnMapping in dv.ColumnMapping.Columns)
+                                {
+                                    // Only mappings of type u.abp() that target this column count.
+                                    // The first one found ends the search, whether or not its
+                                    // source column exists in the row.
+                                    if (string.Equals(columnMapping.type, u.abp(), StringComparison.InvariantCultureIgnoreCase) && string.Equals(columnMapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
+                                    {
+                                        mapping = columnMapping;
+                                        if (this.ooBIY.Columns.Contains(columnMapping.Source))
+                                        {
+                                            value = row[columnMapping.Source].ToString().Trim();
+                                            break;
+                                        }
+                                        else
+                                        {
+                                            value = "";
+                                            break;
+                                        }
+                                    }
+                                }
+                                // An empty mapped value falls back to the row's own column of the
+                                // same name, if there is one. A cell that is trimmed to empty also
+                                // falls back here.
+                                if (string.IsNullOrEmpty(value) && this.ooBIY.Columns.Contains(column.ColumnName))
+                                {
+                                    value = row[column.ColumnName.Trim()].ToString();
+                                }
+                            }
+                        }
+                        else
+                        {
+                            value = row[column.ColumnName].ToString();
+                        }
+                        resultValue = string.Empty;
+                        string error = string.Empty;
+                        // The remaining steps are tried in this order while an error is left: the
+                        // mapping's default, then user mapping, then domain mapping. Each retry
+                        // replaces the error, so only the last attempt's error is reported.
+                        error = this.ApplyFieldValue(item, field, value, out resultValue);
+                        if (!string.IsNullOrEmpty(error) && mapping != null && string.Equals(mapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
+                        {
+                            // When the default equals u.aiv(), the value is left as it is and the
+                            // retry uses the same value.
+                            if (!string.Equals(mapping.DefaultValue, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
+                            {
+                                value = mapping.DefaultValue.Trim();
+                            }
+                            error = this.ApplyFieldValue(item, field, value, out resultValue);
+                        }
+                        if (!string.IsNullOrEmpty(error))
+                        {
+                            // The user template is loaded again for each failing field and stored
+                            // in this.dx. A null result skips user mapping.
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            if (this.dx != null)
+                            {
+                                var users = this.dx.PermissionsMapping.UsersList;
+                                string mappedUser = string.Empty;
+                                foreach (Pelvera.DocKIT.Controls.MappingUsers user in users)
+                                {
+                                    // The user list is matched against the current value without
+                                    // regard to case. The first match wins. With no match, the
+                                    // empty string is applied below.
+                                    if (string.Equals(user.Source, value, StringComparison.InvariantCultureIgnoreCase))
+                                    {
+                                        mappedUser = user.Destination;
+                                        break;
+                                    }
+                                }
+                                error = this.ApplyFieldValue(item, field, mappedUser, out resultValue);
+                            }
+                        }
+
+                        if (!string.IsNullOrEmpty(error))
+                        {
+                            // If the field still fails, the domain template is loaded. The value
+                            // is split by the helper into a domain part and an account part.
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            if (this.dx != null)
+                            {
+                                var domains = this.dx.PermissionsMapping.DomainsList;
+                                string mappedAccount = string.Empty;
+                                var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                string domainName = accountHelper.quDruZ(value);
+                                string accountName = accountHelper.umsqI(value);
+                                foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
+                                {
+                                    // One domain entry may list several source domains separated
+                                    // by commas, and each is trimmed before comparing. The break
+                                    // only leaves the inner loop, so a later matching entry
+                                    // overwrites mappedAccount. The last matching entry wins.
+                                    string[] sourceDomains = domain.Source.Split(',');
+                                    foreach (string sourceDomain in sourceDomains)
+                                    {
+                                        if (string.Equals(sourceDomain.Trim(), domainName.Trim(), StringComparison.InvariantCultureIgnoreCase))
+                                        {
+                                            // The order of the parts depends on the destination.
+                                            // If it contains u.xg(), the account comes first,
+                                            // joined by u.axt(). Otherwise the destination comes
+                                            // first, joined by u.va().
+                                            if (domain.Destination.Contains(u.xg()))
+                                            {
+                                                mappedAccount = accountName + u.axt() + domain.Destination;
+                                                break;
+                                            }
+                                            else
+                                            {
+                                                mappedAccount = domain.Destination + u.va() + accountName;
+                                                break;
+                                            }
+                                        }
+                                    }
+                                }
+                                // With no matching domain, mappedAccount stays empty and the empty
+                                // string is applied.
+                                error = this.ApplyFieldValue(item, field, mappedAccount, out resultValue);
+                            }
+                        }
+                        // yIXDe gets the last value tried, its converted result and the final
+                        // error. It appends to messages and may set hasErrors.
+                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                    }
+                    catch (System.Exception ex)
+                    {
+                        // A failure in one column is logged and the loop moves to the next column.
+                        // That column adds nothing to messages.
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                    }
+                }
+                // The empty string means no messages were collected for this item.
+                if (messages.Length == 0)
+                {
+                    return string.Empty;
+                }
+                else
+                {
+                    return messages.ToString();
+                }
+
+            }
+            catch (System.Exception ex)
+            {
+                // On an outer failure the method also returns the empty string. hasErrors keeps
+                // whatever value it had by then.
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+            }
+            finally
+            {
+                // This runs on every exit path, including the early returns, so the Local setting
+                // never outlasts this call.
+                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+            }
+            return string.Empty;
+        }
+
+        /// <summary>
+        /// Writes each mapped field using the mapping's Source text itself as the value, not a cell
+        /// from the row. There is no default, user or domain fallback here.
+        /// </summary>
+        private string BuildFieldValuesFromMappingSource(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        {
+            var messages = new System.Text.StringBuilder();
+            hasErrors = false;
+            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            string value, sourceValue, resultValue, error;
+            try
+            {
+                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+
+                foreach (DataColumn column in fp.awb)
+                {
+                    field = null;
+                    try
+                    {
+                        field = fp.lzLcFZ[column];
+                        // Same skip rules as the other builders, except that with ZLQ3L equal to
+                        // u.ua() the column name must be listed in fn.
+                        if (field == null || string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fn.Contains(column.ColumnName))
+                        {
+                            continue;
+                        }
+                        processedFields.Add(field);
+
+                        value = string.Empty;
+
+                        sourceValue = string.Empty;
+                        // The loop has no break, so with several mappings for one destination the
+                        // last one's Source is used. With none, the empty string is applied.
+                        foreach (Pelvera.DocKIT.Controls.MappingColumns columnMapping in dv.ColumnMapping.Columns)
+                        {
+                            if (string.Equals(columnMapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
+                            {
+                                sourceValue = columnMapping.Source.Trim();
+                                value = sourceValue;
+                            }
+                        }
+
+                        resultValue = string.Empty;
+                        error = string.Empty;
+                        error = this.ApplyFieldValue(item, field, value, out resultValue);
+                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                    }
+                    catch (System.Exception ex)
+                    {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                    }
+                }
+                if (messages.Length == 0)
+                {
+                    return string.Empty;
+                }
+                else
+                {
+                    return messages.ToString();
+                }
+
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+            }
+            finally
+            {
+                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+            }
+            return string.Empty;
+        }
+
+        /// <summary>
+        /// Handles only the columns named in HCi25, taking each value from ku. The default, user
+        /// and domain fallbacks then run as in BuildFieldValues.
+        /// </summary>
+        private string BuildModifiedFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
+        {
+            var messages = new System.Text.StringBuilder();
+            hasErrors = false;
+            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            Pelvera.DocKIT.Controls.MappingColumns mapping;
+            string value, resultValue, error = string.Empty;
+            try
+            {
+                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+
+                foreach (DataColumn column in fp.awb)
+                {
+                    field = null;
+                    mapping = null;
+                    try
+                    {
+                        field = fp.lzLcFZ[column];
+                        if (field == null || string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || !HCi25.Contains(column.ColumnName))
+                        {
+                            continue;
+                        }
+                        processedFields.Add(field);
+                        value = string.Empty;
+                        // Only the first mapping for this destination is used. With no mapping,
+                        // value stays empty and the default retry below is skipped.
+                        foreach (Pelvera.DocKIT.Controls.MappingColumns columnMapping in dv.ColumnMapping.Columns)
+                        {
+                            if (string.Equals(columnMapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
+                            {
+                                mapping = columnMapping;
+                                // ku reports a problem through this.TEThVZ. A non-empty message is
+                                // added to messages, and the value it returned is still applied.
+                                value = this.ku(column.ColumnName, row, false, out this.TEThVZ);
+                                if (string.IsNullOrEmpty(this.TEThVZ))
+                                {
+                                    break;
+                                }
+                                messages.Append(u.ait() + columnMapping.Destination + u.aiu() + this.TEThVZ);
+                                break;
+                            }
+                        }
+                        resultValue = string.Empty;
+                        error = string.Empty;
+                        error = this.ApplyFieldValue(item, field, value, out resultValue);
+                        if (!string.IsNullOrEmpty(error) && mapping != null && string.Equals(mapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
+                        {
+                            if (!string.Equals(mapping.DefaultValue, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
+                            {
+                                value = mapping.DefaultValue.Trim();
+                            }
+                            error = this.ApplyFieldValue(item, field, value, out resultValue);
+                        }
+                        if (!string.IsNullOrEmpty(error))
+                        {
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            if (this.dx != null)
+                            {
+                                var users = this.dx.PermissionsMapping.UsersList;
+                                string mappedUser = string.Empty;
+                                foreach (Pelvera.DocKIT.Controls.MappingUsers user in users)
+                                {
+                                    if (string.Equals(user.Source, value, StringComparison.InvariantCultureIgnoreCase))
+                                    {
+                                        mappedUser = user.Destination;
+                                        break;
+                                    }
+                                }
+                                error = this.ApplyFieldValue(item, field, mappedUser, out resultValue);
+                            }
+                        }
+
+                        if (!string.IsNullOrEmpty(error))
+                        {
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            if (this.dx != null)
+                            {
+                                var domains = this.dx.PermissionsMapping.DomainsList;
+                                string mappedAccount = string.Empty;
+                                var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                string domainName = accountHelper.quDruZ(value);
+                                string accountName = accountHelper.umsqI(value);
+                                foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
+                                {
+                                    // Here the whole Source is compared with the domain, without
+                                    // splitting on commas. A destination without u.xg() is joined
+                                    // with u.с() instead of u.va().
+                                    if (string.Equals(domain.Source, domainName, StringComparison.InvariantCultureIgnoreCase))
+                                    {
+                                        if (domain.Destination.Contains(u.xg()))
+                                        {
+                                            mappedAccount = accountName + u.axt() + domain.Destination;
+                                            break;
+                                        }
+                                        else
+                                        {
+                                            mappedAccount = domain.Destination + u.с() + accountName;
+                                            break;
+                                        }
+                                    }
+                                }
+                                error = this.ApplyFieldValue(item, field, mappedAccount, out resultValue);
+                            }
+                        }
+                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                    }
+                    catch (System.Exception ex)
+                    {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                    }
+                }
+                if (messages.Length == 0)
+                {
+                    return string.Empty;
+                }
+                else
+                {
+                    return messages.ToString();
+                }
+
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+            }
+            finally
+            {
+                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+            }
+            return string.Empty;
+        }
+
+        /// <summary>
+        /// Dispatches on the exact runtime type. GetType equality does not match derived types. An
+        /// item of any other type is left unchanged, and outputValue stays null.
+        /// </summary>
+        private void SetFieldValue(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        {
+            outputValue = null;
+            try
+            {
+                if (typeof(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a).Equals(item.GetType()))
+                {
+                    __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a typedItem = null;
+                    typedItem = item as __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
+                    // The error string returned by ApplyFieldValue is not passed back to the
+                    // caller. Only outputValue reaches the caller, and failures inside the call
+                    // are logged only.
+                    this.ApplyFieldValue(typedItem, field, value, out outputValue);
+                    typedItem = null;
+                }
+                else if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(item.GetType()))
+                {
+                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a typedItem = null;
+                    typedItem = item as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                    this.ApplyFieldValue(typedItem, field, value, out outputValue);
+                    typedItem = null;
+                }
+                else if (typeof(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b).Equals(item.GetType()))
+                {
+                    __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b typedItem = null;
+                    typedItem = item as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                    this.ApplyFieldValue(typedItem, field, value, out outputValue);
+                    typedItem = null;
+                }
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.alc(), u.alh(), ex.Message);
+            }
+        }
+        /// <summary>
+        /// Converts value according to the field's kind and writes it to the item. Returns the
+        /// conversion error, or the exception message if writing throws. The empty string means
+        /// success.
+        /// </summary>
+        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        {
+            string fieldValue = string.Empty;
+            string error = string.Empty;
+            outputValue = string.Empty;
+
+            try
+            {
+                // The kinds u.akw(), u.akx() and u.aky() are converted and written by their own
+                // handlers. The code below only covers the other kinds.
+                if (field.__nb0abfb095c5eae6afe17cf63() == u.akw())
+                {
+                    error = this.uBzz8Z(item, field, value, out outputValue);
+                }
+                else if (field.__nb0abfb095c5eae6afe17cf63() == u.akx() || field.__nb0abfb095c5eae6afe17cf63() == u.aky())
+                {
+                    error = this.ie(item, field, value, out outputValue);
+                }
+                else
+                {
+                    if (field.__nb0abfb095c5eae6afe17cf63() == u.akz())
+                    {
+                        // For u.akz(), hz produces the output, and the stored value is u.alb()
+                        // followed by that output. It is written even when hz reports an error,
+                        // and then the error gets the u.alf() suffix.
+                        error = this.hz(value, out outputValue);
+                        if (!string.IsNullOrEmpty(error))
+                        {
+                            error = error + u.alf();
+                        }
+                        fieldValue = u.alb() + outputValue;
+                    }
+                    else
+                    {
+                        // BAdatZ fills both outputValue, which is used for reporting, and
+                        // fieldValue, which is stored.
+                        error = field.BAdatZ(value, ref outputValue, ref fieldValue);
+
+                    }
+                    // The value is stored under the field's d6vDpZ name, so that name must be the
+                    // one the item expects.
+                    item.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), fieldValue);
+
+                }
+
+            }
+            catch (System.Exception ex)
+            {
+                error = ex.Message;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.alc(), u.alg(), ex.Message);
+            }
+            return error;
+        }
+
+        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        {
+            string fieldValue = string.Empty;
+            string error = string.Empty;
+            outputValue = string.Empty;
+
+            try
+            {
+                if (field.__nb0abfb095c5eae6afe17cf63() == u.akw())
+                {
+                    error = this.uBzz8Z(item, field, value, out outputValue);
+
+                }
+                else if (field.__nb0abfb095c5eae6afe17cf63() == u.akx() || field.__nb0abfb095c5eae6afe17cf63() == u.aky())
+                {
+                    error = this.ie(item, field, value, out outputValue);
+
+                }
+                else
+                {
+                    if (field.__nb0abfb095c5eae6afe17cf63() == u.akz())
+                    {
+                        error = this.hz(value, out outputValue);
+                        if (!string.IsNullOrEmpty(error))
+                        {
+                            // This overload adds the u.ala() suffix, where the previous overload
+                            // adds u.alf().
+                            error = error + u.ala();
+                        }
+                        fieldValue = u.alb() + outputValue;
+                    }
+                    else
+                    {
+                        error = field.BAdatZ(value, ref outputValue, ref fieldValue);
+
+                    }
+                    item.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), fieldValue);
+                }
+
+
+            }
+            catch (System.Exception ex)
+            {
+                error = ex.Message;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.alc(), u.ale(), ex.Message);
+            }
+            return error;
+        }
+
+        private string ApplyFieldValue(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string outputValue)
+        {
+            string fieldValue = string.Empty;
+            string error = string.Empty;
+            outputValue = string.Empty;
+
+            try
+            {
+                if (field.__nb0abfb095c5eae6afe17cf63() == u.akw())
+                {
+                    // UUlxKZ is raised whenever a u.akw() field is handled for this kind of item.
+                    // BuildFieldValues clears it before each row.
+                    UUlxKZ = true;
+                    error = this.uBzz8Z(item, field, value, out outputValue);
+
+                }
+                else if (field.__nb0abfb095c5eae6afe17cf63() == u.akx() || field.__nb0abfb095c5eae6afe17cf63() == u.aky())
+                {
+                    error = this.ie(item, field, value, out outputValue);
+
+                }
+                else
+                {
+                    if (field.__nb0abfb095c5eae6afe17cf63() == u.akz())
+                    {
+                        error = this.hz(value, out outputValue);
+                        if (!string.IsNullOrEmpty(error))
+                        {
+                            error = error + u.ala();
+                        }
+                        fieldValue = u.alb() + outputValue;
+                    }
+                    else
+                    {
+                        error = field.BAdatZ(value, ref outputValue, ref fieldValue);
+
+                    }
+
+                    // This overload passes the field object and outputValue, not fieldValue as the
+                    // other two overloads do.
+                    item.__n0dbb4f2970696647f5a04bd4(field, outputValue);
+
+                }
+
+
+            }
+            catch (System.Exception ex)
+            {
+                error = ex.Message;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.alc(), u.ald(), ex.Message);
+            }
+            return error;
+        }
+
+
+        /// <summary>
+        /// Returns true only for the reference column, and only when the current action says it
+        /// must not be written. Every other field returns false and is processed.
+        /// </summary>
+        private bool jl(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)
+        {
+            try
+            {
+                if (field != null)
+                {
+                    if (string.Compare(fl.Metadata.ReferenceColumn, field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
+                    {
+                        // CreateNew and OverwriteItem write the reference column. For
+                        // UpdateOrCreate the item decides. Any other action value falls through
+                        // and skips the column.
+                        switch (gc)
+                        {
+                            case j8osm.ItemActionOptions.CreateNew:
+                                return false;
+
+                            case j8osm.ItemActionOptions.UpdateOrCreate:
+                                return item.__ncaf97de34d89f8a7e0b0c006();
+
+                            case j8osm.ItemActionOptions.OverwriteItem:
+                                return false;
+                        }
+                        return true;
+                    }
+                }
+
+
+            }
+            catch (System.Exception ex)
+            {
+                // If the check throws, the field is treated as writable.
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.aix(), ex.Message);
+            }
+
+            return false;
+        }
+
+        /// <summary>
+        /// Same flow as the BuildFieldValues above, for this item type. useSecondaryColumns selects
+        /// fp.awc instead of fp.awb.
+        /// </summary>
+        private string BuildFieldValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, System.Data.DataRow row, out bool hasErrors, bool useSecondaryColumns)
+        {
+            var messages = new System.Text.StringBuilder();
+            hasErrors = false;
+
+            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field = null;
+            var processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            Pelvera.DocKIT.Controls.MappingColumns mapping = null;
+            string error = string.Empty;
+            try
+            {
+                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Local);
+
+                // The flag is cleared before the loop, so after the call it shows only whether
+                // this row touched a u.akw() field.
+                this.UUlxKZ = false;
+
+                System.Collections.Generic.List<DataColumn> columns = null;
+                if (useSecondaryColumns)
+                {
+                    columns = fp.awc;
+                }
+                else
+                {
+                    columns = fp.awb;
+                }
+                foreach (DataColumn column in columns)
+                {
+                    mapping = null;
+                    try
+                    {
+                        field = fp.lzLcFZ[column];
+                        // field is not reset per column. If the lookup throws, the catch below
+                        // logs the exception with no further effect.
+                        if (field == null || string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0 || processedFields.Contains(field) || this.jl(item, field) || ZLQ3L == u.ua() && !fm.Contains(column))
+                        {
+                            continue;
+                        }
+                        processedFields.Add(field);
+                        string value = string.Empty;
+
+                        if (ZLQ3L == u.ua())
+                        {
+                            if (this.ooBIY.Columns.Contains(column.ColumnName) && (int)fl.Lookup.MappingOption == 0)
+                            {
+                                value = row[column.ColumnName].ToString();
+                            }
+                            else
+                            {
+                                foreach (Pelvera.DocKIT.Controls.MappingColumns columnMapping in dv.ColumnMapping.Columns)
+                                {
+                                    if (string.Equals(columnMapping.type, u.abp(), StringComparison.InvariantCultureIgnoreCase) && string.Equals(columnMapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
+                                    {
+                                        mapping = columnMapping;
+                                        if (this.ooBIY.Columns.Contains(columnMapping.Source))
+                                        {
+                                            value = row[columnMapping.Source].ToString().Trim();
+                                            break;
+                                        }
+                                        else
+                                        {
+                                            value = "";
+                                            break;
+                                        }
+                                    }
+                                }
+                                if (string.IsNullOrEmpty(value) && this.ooBIY.Columns.Contains(column.ColumnName))
+                                {
+                                    value = row[column.ColumnName.Trim()].ToString();
+                                }
+                            }
+                        }
+
+                        else
+                        {
+                            value = row[column.ColumnName].ToString();
+                        }
+
+                        string resultValue = string.Empty;
+                        error = this.ApplyFieldValue(item, field, value, out resultValue);
+                        // Unlike the other builders, a failing field whose default equals u.aiv()
+                        // is skipped at once. It gets no user or domain mapping and adds nothing
+                        // to messages.
+                        if (!string.IsNullOrEmpty(error) && mapping != null)
+                        {
+                            if (string.Equals(mapping.DefaultValue, u.aiv(), StringComparison.InvariantCultureIgnoreCase))
+                            {
+                                continue;
+
+                            }
+                            value = mapping.DefaultValue.Trim();
+                            error = this.ApplyFieldValue(item, field, value, out resultValue);
+                        }
+                        if (!string.IsNullOrEmpty(error))
+                        {
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
+                            if (this.dx != null)
+                            {
+                                var users = this.dx.PermissionsMapping.UsersList;
+                                string mappedUser = string.Empty;
+                                foreach (Pelvera.DocKIT.Controls.MappingUsers user in users)
+                                {
+                                    if (string.Equals(user.Source, value, StringComparison.InvariantCultureIgnoreCase))
+                                    {
+                                        mappedUser = user.Destination;
+                                        break;
+                                    }
+                                }
+                                error = this.ApplyFieldValue(item, field, mappedUser, out resultValue);
+                            }
+                        }
+
+                        if (!string.IsNullOrEmpty(error))
+                        {
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.DomainTemplateName, false, true);
+                            if (this.dx != null)
+                            {
+                                var domains = this.dx.PermissionsMapping.DomainsList;
+                                string mappedAccount = string.Empty;
+                                var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                string domainName = accountHelper.quDruZ(value);
+                                string accountName = accountHelper.umsqI(value);
+                                foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
+                                {
+                                    string[] sourceDomains = domain.Source.Split(',');
+                                    foreach (string sourceDomain in sourceDomains)
+                                    {
+                                        // The domain part is not trimmed here, while the first
+                                        // BuildFieldValues trims it before comparing.
+                                        if (string.Equals(sourceDomain.Trim(), domainName, StringComparison.InvariantCultureIgnoreCase))
+                                        {
+                                            if (domain.Destination.Contains(u.xg()))
+                                            {
+                                                mappedAccount = accountName + u.axt() + domain.Destination;
+                                                break;
+                                            }
+                                            else
+                                            {
+                                                mappedAccount = domain.Destination + u.va() + accountName;
+                                                break;
+                                            }
+                                        }
+                                    }
+                                }
+                                error = this.ApplyFieldValue(item, field, mappedAccount, out resultValue);
+                            }
+                        }
+
+                        // Messages are collected per field in column order. The caller receives
+                        // them joined as one string.
+                        this.yIXDe(field, value, resultValue, error, messages, ref hasErrors);
+                    }
+                    catch (System.Exception ex)
+                    {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+                    }
+                }
+                if (messages.Length == 0)
+                {
+                    return string.Empty;
+                }
+                else
+                {
+                    return messages.ToString();
+                }
+
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
+            }
+            finally
+            {
+                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+            }
+            return string.Empty;
+        }
+    }
+}

@@ -1,0 +1,976 @@
+using System;
+
+namespace nxZDiZ
+{
+    
+    
+    public partial class j8osm : f, __nd696e69bc17857f94b8e2375.C0mct
+    {
+        /// <summary>
+        /// Applies folder metadata for one item: finds its source row, then sets content type,
+        /// dates, authors, approval status and mapped columns in that order. Nothing past the row
+        /// lookup runs when the pending action is Delete.
+        /// </summary>
+        private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        {
+            System.Data.DataRow[] matchingRows = null;
+            // Only the first matching row is used later; extra rows with the same key are ignored.
+            matchingRows = AfjeB(e.__na125081a0ea7a5c88b26f709());
+            // Both branches record the match the same way; only this branch also passes the row to
+            // R18Bs before hq runs.
+            if (ZLQ3L == a.y.um())
+            {
+                if (((matchingRows != null) 
+                            && (matchingRows.Length != 0)))
+                {
+                    this.de = true;
+                    this.en = matchingRows[0];
+                    this.R18Bs(this.en);
+                }
+                else
+                {
+                    // With no source table loaded, a missing row is not marked as a problem, so de
+                    // keeps its earlier value.
+                    if ((this.ooBIY != null))
+                    {
+                        this.de = false;
+                        this.ubryP = true;
+                    }
+                }
+                this.hq(this.KUZEz, this.dr, 0, this.ds, this.Rvpqe, this.du, "", this.WEw05, this.dt, this.qnBPAZ, this.AXP7rZ, true);
+            }
+            else
+            {
+                if (((matchingRows != null) 
+                            && (matchingRows.Length != 0)))
+                {
+                    this.de = true;
+                    this.en = matchingRows[0];
+                }
+                else
+                {
+                    if ((this.ooBIY != null))
+                    {
+                        this.de = false;
+                        this.ubryP = true;
+                    }
+                }
+                this.hq(this.KUZEz, this.dr, 0, this.ds, this.Rvpqe, this.du, "", this.WEw05, this.dt, this.qnBPAZ, this.AXP7rZ, true);
+            }
+            this.hr(e);
+            // A folder being deleted needs no metadata, so none of the steps below run for it.
+            if ((this.gx != j8osm.ItemActionOptions.Delete))
+            {
+                // In the other mode the content type settings are first copied from cz into gl,
+                // and nothing is applied when cz is null.
+                if ((this.gl.__n092b58ae8835945738faf618() == a.y.ώ()))
+                {
+                    this.Hd6Am(e);
+                }
+                else
+                {
+                    if ((null != this.cz))
+                    {
+                        this.gl.Metadata.FolderContentTypeOption = this.cz.MetadataSettings.FolderContentTypeOption;
+                        this.gl.Metadata.FolderContentType = this.cz.MetadataSettings.FolderContentType;
+                        this.Hd6Am(e);
+                    }
+                }
+                System.String rowMessage;
+                // Row-driven values are only read when a row was matched. Any message is appended
+                // to LzuhVZ, and a non-empty LzuhVZ marks the item as having warnings.
+                if (((this.de 
+                            && (this.en != null)))) {
+                    rowMessage = PZzPXZ(e, this.en, out this.dd);
+                    this.LzuhVZ = jv(this.LzuhVZ, rowMessage);
+                    this.ubryP = ((this.ubryP 
+                                || (this.LzuhVZ != string.Empty)));
+                }
+                if ((ZLQ3L == a.y.ώ()))
+                {
+                    this.SetFolderDates(e);
+                }
+                else
+                {
+                    if ((null != this.cz))
+                    {
+                        // The created and modified date settings are copied from cz before
+                        // SetFolderDates reads them from gl.
+                        this.gl.Metadata.ImportFolderCreatedDate = this.cz.MetadataSettings.ImportFolderCreatedDate;
+                        this.gl.Metadata.FolderCreatedDateOptions = this.cz.MetadataSettings.FolderCreatedDateOptions;
+                        this.gl.Metadata.FolderCreatedDate = this.cz.MetadataSettings.FolderCreatedDate;
+                        this.gl.Metadata.ImportFolderModifiedDate = this.cz.MetadataSettings.ImportFolderModifiedDate;
+                        this.gl.Metadata.FolderModifiedDateOptions = this.cz.MetadataSettings.FolderModifiedDateOptions;
+                        this.gl.Metadata.FolderModifiedDate = this.cz.MetadataSettings.FolderModifiedDate;
+                        this.SetFolderDates(e);
+                    }
+                }
+                if ((ZLQ3L == a.y.ώ()))
+                {
+                    this.im(e);
+                }
+                else
+                {
+                    if ((null != this.cz))
+                    {
+                        this.gl.Metadata.ImportFolderCreatedBy = this.cz.MetadataSettings.ImportFolderCreatedBy;
+                        this.gl.Metadata.FolderCreatedByOptions = this.cz.MetadataSettings.FolderCreatedByOptions;
+                        this.gl.Metadata.FolderCreatedBy = this.cz.MetadataSettings.FolderCreatedBy;
+                        // The modified-by import flag is taken from the file setting
+                        // ImportFileModifiedBy, not from a folder setting, so changing the file
+                        // option also changes folders.
+                        this.gl.Metadata.ImportFolderModifiedBy = this.cz.MetadataSettings.ImportFileModifiedBy;
+                        this.gl.Metadata.FolderModifiedByOptions = this.cz.MetadataSettings.FolderModifiedByOptions;
+                        this.gl.Metadata.FolderModifiedBy = this.cz.MetadataSettings.FolderModifiedBy;
+                        this.im(e);
+                    }
+                }
+                // Approval state is reset for each item so a message or flag from the previous
+                // folder cannot leak into this one.
+                this.itg8QZ = "";
+                this.dj = false;
+                this.qsvqbZ = false;
+                if ((ZLQ3L == a.y.ώ()))
+                {
+                    this.itg8QZ = this.iy(true, this.gp);
+                }
+                else
+                {
+                    if ((null != this.cz))
+                    {
+                        this.itg8QZ = this.iy(true, this.gp);
+                        this.gl.Metadata.FolderContentApprovalStatus = this.cz.MetadataSettings.FolderContentApprovalStatus;
+                        this.gl.Metadata.FolderContentApprovalStatusColumnName = this.cz.MetadataSettings.FolderContentApprovalStatusColumnName;
+                        this.gl.Metadata.FolderApproverCommentsOption = this.cz.MetadataSettings.FolderApproverCommentsOption;
+                        this.gl.Metadata.FolderContentApprovalStatusComment = this.cz.MetadataSettings.FolderContentApprovalStatusComment;
+                    }
+                }
+                try
+                {
+                    // The approval status is worked out only when iy returned no message. A
+                    // non-empty result from iy is treated as an error and prefixed below.
+                    if ((this.itg8QZ == ""))
+                    {
+                        switch (this.gl.Metadata.FolderContentApprovalStatus)
+                        {
+                            case Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending:
+                                this.itg8QZ = "";
+                                this.eo = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+                                this.ep = "";
+                                break;
+                            // When no row matched, itg8QZ, eo and ep all keep their earlier values
+                            // for this option.
+                            case Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.FromColumn:
+                                if (((matchingRows != null) 
+                                            && (matchingRows.Length != 0)))
+                                {
+                                    // A missing status column gives an error message naming that
+                                    // column instead of throwing on the row indexer.
+                                    if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusColumnName))
+                                    {
+                                        this.itg8QZ = this.it(matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
+                                    }
+                                    else
+                                    {
+                                        this.itg8QZ = ((a.y.yo() 
+                                                    + (this.gl.Metadata.FolderContentApprovalStatusColumnName 
+                                                    + a.y.yp())));
+                                    }
+                                    this.ep = "";
+                                }
+                                break;
+                            default:
+                                this.itg8QZ = "";
+                                this.eo = this.gl.Metadata.FolderContentApprovalStatus;
+                                this.ep = "";
+                                break;
+                        }
+                        // Pending status never carries an approver comment, so the comment is only
+                        // read for the other statuses.
+                        if ((this.gl.Metadata.FolderContentApprovalStatus != Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending))
+                        {
+                            switch (this.gl.Metadata.FolderApproverCommentsOption)
+                            {
+                                case Pelvera.DocKIT.Controls.ApproverCommentOptions.None:
+                                    this.ep = "";
+                                    break;
+                                case Pelvera.DocKIT.Controls.ApproverCommentOptions.FromColumn:
+                                    // If the comment column is absent, ep keeps the empty value
+                                    // set by the status switch above.
+                                    if ((((matchingRows != null) 
+                                                    && ((matchingRows.Length != 0) 
+                                                    && this.ooBIY.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusComment)))))
+                                    {
+                                        this.ep = matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusComment].ToString();
+                                    }
+                                    break;
+                                default:
+                                    this.ep = this.iz(this.gl.Metadata.FolderContentApprovalStatusComment, true);
+                                    break;
+                            }
+                        }
+                        // When the status could not be set, the alternate status from cz is tried.
+                        // If that also fails, or no alternate is set, dj marks the message as a
+                        // warning rather than an error.
+                        if ((false == string.IsNullOrEmpty(this.itg8QZ))) {
+                            // This reads cz without a null check, so it relies on cz having been
+                            // set whenever a status error reaches this point.
+                            if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderContentApprovalStatus, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
+                            {
+                                this.itg8QZ = this.it(this.cz.MetadataSettings.AlternateFolderContentApprovalStatus, true);
+                                if (string.IsNullOrEmpty(this.itg8QZ))
+                                {
+                                    this.dj = true;
+                                    this.itg8QZ = ((a.y.ajn() 
+                                                    + (this.cz.MetadataSettings.AlternateFolderContentApprovalStatus + a.y.aln())));
+                                }
+                            }
+                            else
+                            {
+                                this.dj = true;
+                                if (this.gp.__n1c5b1d8e326d96069b1abf1a())
+                                {
+                                    this.itg8QZ = a.y.alo();
+                                }
+                                else
+                                {
+                                    this.itg8QZ = a.y.alp();
+                                }
+                            }
+                        }
+                        // Only messages not already classed as warnings get the error prefix and
+                        // set qsvqbZ.
+                        if (((false == string.IsNullOrEmpty(this.itg8QZ)) 
+                                    && (this.dj == false)))
+                        {
+                            this.itg8QZ = jv(a.y.alq(), this.itg8QZ);
+                            this.qsvqbZ = true;
+                        }
+                    }
+                    else
+                    {
+                        this.itg8QZ = jv(a.y.alq(), this.itg8QZ);
+                        this.qsvqbZ = true;
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    Pelvera.Windows.Application.Logging.IErrorLogWriter writer = Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter;
+                    System.String category = a.y.xz();
+                    System.String message = a.y.alr();
+                    object[] args = new object[2];
+                    args[0] = a.y.als();
+                    args[1] = ex.Message;
+                    writer.WriteToLog(category, message, args);
+                }
+                {
+                    System.String firstColumnMessage = "";
+                    System.Boolean firstColumnTypeFound = false;
+                    if ((null != this.cz))
+                    {
+                        // tgfWZ runs only if at least one mapped column has the first type. The
+                        // loop stops at the first match.
+                        foreach (Pelvera.DocKIT.Controls.MappingColumns mappedColumn in this.cz.ColumnMapping.Columns)
+                        {
+                            if ((System.String.Equals(mappedColumn.type, a.y.ayq(), StringComparison.InvariantCultureIgnoreCase) == true))
+                            {
+                                firstColumnTypeFound = true;
+                                break;
+                            }
+                        }
+                    }
+                    if ((firstColumnTypeFound == true))
+                    {
+                        // This is called even when en is null, when no source row matched.
+                        firstColumnMessage = tgfWZ(e, this.en, out this.dd);
+                        this.LzuhVZ = jv(this.LzuhVZ, firstColumnMessage);
+                        this.ubryP = ((this.ubryP 
+                                    || (this.LzuhVZ != string.Empty)));
+                    }
+                    System.String secondColumnMessage = "";
+                    System.Boolean secondColumnTypeFound = false;
+                    if ((null != this.cz))
+                    {
+                        foreach (Pelvera.DocKIT.Controls.MappingColumns mappedColumn in this.cz.ColumnMapping.Columns)
+                        {
+                            if ((System.String.Equals(mappedColumn.type, a.y.aaj(), StringComparison.InvariantCultureIgnoreCase) == true))
+                            {
+                                secondColumnTypeFound = true;
+                                break;
+                            }
+                        }
+                    }
+                    if ((secondColumnTypeFound == true))
+                    {
+                        secondColumnMessage = Y3zlt(e, this.en, out this.dd);
+                        this.LzuhVZ = jv(this.LzuhVZ, secondColumnMessage);
+                        this.ubryP = ((this.ubryP 
+                                    || (this.LzuhVZ != string.Empty)));
+                    }
+                }
+            }
+        }
+        
+        /// <summary>
+        /// Adds a message for each required mapped column that has no value on the item, and sets
+        /// dd so the caller can reject the item.
+        /// </summary>
+        private void ValidateRequiredColumns(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        {
+            // Terminates any earlier message before more text is added, so each entry stays
+            // separate.
+            if (((this.LzuhVZ != string.Empty) 
+                        && (false == this.LzuhVZ.EndsWith(a.y.ε()))))
+            {
+                this.LzuhVZ = (this.LzuhVZ + a.y.aag());
+            }
+            try
+            {
+                if ((this.gs != null))
+                {
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 mappedColumn in this.gp.__nec6e1c77fb34b500939e1aa0())
+                    {
+                        // A column is checked only if it is non-null, q4CKF() is true, it is
+                        // listed in gs, rtMrnZ() is empty, and it is not already a value in
+                        // gq.ayi.
+                        if (((((mappedColumn != null) 
+                                        && (mappedColumn.q4CKF() == true)) 
+                                        && (((this.gs.__n52f93d682d7c9df3b8bd9705.Contains(mappedColumn.d6vDpZ()) == true) 
+                                        && (string.Equals(mappedColumn.rtMrnZ(), string.Empty, StringComparison.Ordinal) == true)))) 
+                                        && (this.gq.ayi.ContainsValue(mappedColumn) == false)))
+                        {
+                            if (((e != null) 
+                                        && (this.IsFieldValueEmpty(e, mappedColumn.d6vDpZ()) == true)))
+                            {
+                                this.dd = true;
+                                if (((this.LzuhVZ != string.Empty) 
+                                            && (false == this.LzuhVZ.EndsWith(a.y.ε()))))
+                                {
+                                    this.LzuhVZ = (this.LzuhVZ + a.y.ε());
+                                }
+                                this.LzuhVZ = (this.LzuhVZ + (a.y.ys() + (mappedColumn.ytPx1Z() + a.y.alk())));
+                                this.ubryP = ((this.ubryP 
+                                            || (this.LzuhVZ != string.Empty)));
+                            }
+                        }
+                    }
+                }
+            }
+            catch (System.Exception ex)
+            {
+                Pelvera.Windows.Application.Logging.IErrorLogWriter writer = Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter;
+                System.String category = a.y.xr();
+                System.String message = a.y.all();
+                object[] args = new object[2];
+                args[0] = a.y.alm();
+                args[1] = ex.Message;
+                writer.WriteToLog(category, message, args);
+            }
+        }
+        
+        /// <summary>
+        /// Returns true when the field is missing, null, or converts to an empty string. It also
+        /// returns true when reading the field throws, so an unreadable field counts as empty.
+        /// </summary>
+        private System.Boolean IsFieldValueEmpty(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, System.String fieldName)
+        {
+            System.Boolean isEmpty = true;
+            try
+            {
+                isEmpty = ((((null == e.TqrxlZ()[fieldName]) 
+                            || (System.String.IsNullOrEmpty(e.TqrxlZ()[fieldName].ToString()) == true)) 
+                            == true));
+            }
+            catch (System.Exception ex)
+            {
+                isEmpty = true;
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.ahw(), a.y.alj(), ex.Message);
+            }
+            return isEmpty;
+        }
+        
+        /// <summary>
+        /// Runs the whole preparation for one folder item. Returns false when the item must be
+        /// skipped; the skip paths call ZmeCY and eaBt before returning.
+        /// </summary>
+        private System.Boolean PrepareFolderItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        {
+            this.io();
+            this.je(e);
+            this.ip(e);
+            this.pXiaR();
+            // Metadata has to be applied before ValidateRequiredColumns, because the
+            // required-field check reads the values set here.
+            this.ApplyFolderMetadata(e);
+            this.hp();
+            this.ValidateRequiredColumns(e);
+            // This starts as ErrorOccurred, so when the rules are not evaluated a later db ==
+            // false is reported as a rule error.
+            j8osm.MetadataRuleValidationResult ruleResult = j8osm.MetadataRuleValidationResult.ErrorOccurred;
+            System.String ruleMessage = "";
+            // If neither update nor delete rules are active, the item is always imported.
+            if ((((this.cu == true) 
+                        || (this.ZISES == true)))) {
+                if ((this.umLokZ == true))
+                {
+                    ruleResult = this.hs(out ruleMessage);
+                    if ((ruleResult == j8osm.MetadataRuleValidationResult.Satisfied))
+                    {
+                        // The Satisfied case looks at both rule settings together, whatever the
+                        // current action.
+                        if (((this.gl.UpdateRuleSettings.ImportIfRuleSatisfied == true) 
+                                    || (this.gl.DeleteRuleSettings.ImportIfRuleSatisfied == true)))
+                        {
+                            this.db = true;
+                        }
+                    }
+                    else if ((ruleResult == j8osm.MetadataRuleValidationResult.Unsatisfied))
+                    {
+                        // Only this mode picks the delete or update rule by action. The other mode
+                        // always uses the update rule.
+                        if ((ZLQ3L == a.y.ώ()))
+                        {
+                            if ((this.gx == j8osm.ItemActionOptions.Delete))
+                            {
+                                if ((this.gl.DeleteRuleSettings.ImportIfRuleSatisfied == false))
+                                {
+                                    this.db = true;
+                                }
+                            }
+                            else
+                            {
+                                if ((this.gl.UpdateRuleSettings.ImportIfRuleSatisfied == false))
+                                {
+                                    this.db = true;
+                                }
+                            }
+                        }
+                        else
+                        {
+                            if ((this.gl.UpdateRuleSettings.ImportIfRuleSatisfied == false))
+                            {
+                                this.db = true;
+                            }
+                        }
+                    }
+                    else if ((ruleResult == j8osm.MetadataRuleValidationResult.ErrorOccurred))
+                    {
+                        this.db = false;
+                    }
+                }
+                else
+                {
+                    // When umLokZ is false, db keeps whatever value it had before this call.
+                    this.umLokZ = false;
+                }
+            }
+            else
+            {
+                this.db = true;
+            }
+            // A rule error gives code -704 with the rule message. An unsatisfied rule gives code
+            // 20 and increments the fq counter.
+            if ((this.db == false))
+            {
+                if ((ruleResult == j8osm.MetadataRuleValidationResult.ErrorOccurred))
+                {
+                    this.bWxRE = -704;
+                    this.ff = a.y.ald();
+                    if ((this.umLokZ == true))
+                    {
+                        this.xmw2z = ruleMessage;
+                    }
+                    else
+                    {
+                        this.xmw2z = this.gt;
+                    }
+                }
+                else
+                {
+                    this.bWxRE = 20;
+                    this.ff = a.y.ale();
+                    this.fq = (this.fq + 1);
+                }
+            }
+            // Each message is passed with its error flag; the flag decides whether it is an error
+            // or a warning.
+            GbUgKZ(el, df);
+            GbUgKZ(itg8QZ, qsvqbZ);
+            GbUgKZ(RHTEP, dg);
+            GbUgKZ(em, dh);
+            GbUgKZ(C43qHZ, rEG4R);
+            GbUgKZ(GC4gBZ, di);
+            // When the source table exists but this item had no row, the message gets a prefix.
+            // Which prefix is used depends on whether the item is still imported.
+            if (((this.ubryP == true) 
+                        && ((this.de == false) 
+                        && (this.ooBIY != null)))) {
+                if (((this.db == false) 
+                            || ((this.dd == true) 
+                            || (this.dc == true)))) {
+                    this.LzuhVZ = jv(a.y.alf(), this.LzuhVZ);
+                }
+                else {
+                    this.LzuhVZ = jv(a.y.alg(), this.LzuhVZ);
+                }
+            }
+            if (((this.ubryP == true) 
+                        && (this.LzuhVZ != string.Empty)))
+            {
+                // gh is set once and stays true; it only becomes true for items with a matched
+                // row.
+                if ((false == this.gh))
+                {
+                    if ((this.de == true))
+                    {
+                        this.gh = true;
+                    }
+                }
+                if (((this.xmw2z != string.Empty) 
+                            && (false == this.xmw2z.EndsWith(a.y.ε()))))
+                {
+                    this.xmw2z = (this.xmw2z + a.y.ε());
+                }
+                this.xmw2z = (this.xmw2z + (a.y.alh() + this.LzuhVZ));
+                jc(this.en, this.LzuhVZ);
+            }
+            // yVWHu forces a skip even when the rules allow import.
+            if (((this.db == false) 
+                        || (this.yVWHu == true))) {
+                this.ZmeCY();
+                this.eaBt();
+                return false;
+            }
+            else {
+                // A missing required value rejects the item with code -800 and counts it in fo.
+                // Warnings gathered so far are replaced by a fixed message.
+                if ((this.dd == true))
+                {
+                    this.fo = (this.fo + 1);
+                    this.bWxRE = -800;
+                    this.ff = a.y.ack();
+                    this.xmw2z = a.y.ali();
+                    this.XxJjXZ = string.Empty;
+                    this.ZmeCY();
+                    this.eaBt();
+                    return false;
+                }
+            }
+            return true;
+        }
+        
+        /// <summary>
+        /// Converts value for the column by its type. If anything throws, the exception message is
+        /// returned as the result, so callers cannot tell an error from a real value.
+        /// </summary>
+        private System.String ConvertColumnValue(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column, System.String value, out System.String importedColumnType)
+        {
+            System.String columnTypeText = string.Empty;
+            System.String result = string.Empty;
+            importedColumnType = string.Empty;
+            try
+            {
+                if ((column.__nb0abfb095c5eae6afe17cf63() == a.y.aku()))
+                {
+                    result = this.uBzz8Z(e, column, value, out importedColumnType);
+                }
+                else
+                {
+                    if ((((column.__nb0abfb095c5eae6afe17cf63() == a.y.akv()) 
+                                || (column.__nb0abfb095c5eae6afe17cf63() == a.y.akw()))))
+                    {
+                        result = this.hk(e, column, value, out importedColumnType);
+                    }
+                    else
+                    {
+                        if ((column.__nb0abfb095c5eae6afe17cf63() == a.y.akx()))
+                        {
+                            result = this.hf(value, out importedColumnType);
+                            if ((System.String.IsNullOrEmpty(result) == false))
+                            {
+                                // The suffix is appended only to a non-empty result; the type text
+                                // is stored on e either way.
+                                result = (result + a.y.aky());
+                            }
+                            columnTypeText = (a.y.akz() + importedColumnType);
+                            e.__n1c6492379ec0332392778fe9(column.d6vDpZ(), columnTypeText);
+                        }
+                        else
+                        {
+                            System.String columnType = column.__nb0abfb095c5eae6afe17cf63();
+                            if ((columnType != null))
+                            {
+                                // Columns of these three types are marked Local before conversion,
+                                // so their values are read as local time.
+                                if (((columnType == a.y.td()) 
+                                            || ((columnType == a.y.ala()) 
+                                            || (columnType == a.y.alb()))))
+                                {
+                                    e.__na8e3d726f580eb7071e9ef5a(column.d6vDpZ(), System.DateTimeKind.Local);
+                                }
+                            }
+                            result = column.BAdatZ(value, ref importedColumnType, ref columnTypeText, false);
+                            e.__n0dbb4f2970696647f5a04bd4(column.d6vDpZ(), importedColumnType);
+                        }
+                    }
+                }
+            }
+            catch (System.Exception ex)
+            {
+                result = ex.Message;
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.aiv(), a.y.alc(), ex.Message);
+            }
+            return result;
+        }
+        
+        /// <summary>
+        /// Sets the created and then the modified date of the folder. Each date comes from its
+        /// option: now, a manual value, a row column, or a field on e. Each error is stored as a
+        /// message with its own flag.
+        /// </summary>
+        private void SetFolderDates(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+        {
+            if ((this.gl.Metadata.ImportFolderCreatedDate == true))
+            {
+                System.String createdValue = "";
+                System.String createdError = "";
+                // The created date sets dj to true but the modified date sets it to false, so a
+                // created-date message is never flagged as an error unless the settings check
+                // fails.
+                this.dj = true;
+                this.dg = false;
+                this.RHTEP = "";
+                createdError = this.nZG2jZ(false, true);
+                if ((System.String.IsNullOrEmpty(createdError) == true))
+                {
+                    switch (this.gl.Metadata.FolderCreatedDateOptions)
+                    {
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Now:
+                            this.qPBhn = System.DateTime.Now;
+                            break;
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Manual:
+                            this.qPBhn = System.DateTime.MinValue;
+                            try
+                            {
+                                // The manual date is parsed with the current culture, so the same
+                                // text can give different dates on machines with different
+                                // regional settings.
+                                this.qPBhn = System.DateTime.Parse(this.gl.Metadata.FolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
+                            }
+                            catch (System.Exception ex)
+                            {
+                                createdError = ((a.y.akj() 
+                                            + (ex.Message 
+                                            + (a.y.akk() 
+                                            + (this.gl.Metadata.FolderCreatedDate + a.y.yt())))));
+                                this.qPBhn = System.DateTime.Now;
+                            }
+                            break;
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.FromColumn:
+                            // With no matched row, qPBhn stays MinValue. Later this writes
+                            // MinValue as the created date.
+                            this.qPBhn = System.DateTime.MinValue;
+                            if ((null != this.en))
+                            {
+                                if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderCreatedDate))
+                                {
+                                    createdValue = this.en[this.gl.Metadata.FolderCreatedDate].ToString();
+                                }
+                                else
+                                {
+                                    createdValue = System.DateTime.Now.ToString();
+                                    createdError = ((a.y.yo() 
+                                                + (this.gl.Metadata.FolderCreatedDate 
+                                                + a.y.yp())));
+                                }
+                                // With a date format "dd/MM/yyyy" and a time format "HH:mm", and
+                                // zd() as the joiner, the exact pattern is the two joined. If both
+                                // are blank only the joiner is left, and Trim turns it into empty,
+                                // which falls back to a culture parse.
+                                System.String createdFormat = (this.gl.Lookup.DateFormat 
+                                            + (a.y.zd() + this.gl.Lookup.TimeFormat));
+                                try
+                                {
+                                    if ((createdFormat.Trim() == string.Empty))
+                                    {
+                                        this.qPBhn = System.DateTime.Parse(createdValue, System.Globalization.CultureInfo.CurrentCulture);
+                                    }
+                                    else
+                                    {
+                                        this.qPBhn = System.DateTime.ParseExact(createdValue, createdFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
+                                    }
+                                }
+                                catch (System.Exception ex)
+                                {
+                                    createdError = ((a.y.ys() 
+                                                + (this.gl.Metadata.FolderCreatedDate 
+                                                + (a.y.akl() 
+                                                + (ex.Message 
+                                                + (a.y.zd() 
+                                                + Pelvera.Windows.Application.Text.StringFormat.Quotes(createdValue)))))));
+                                    this.qPBhn = System.DateTime.Now;
+                                }
+                            }
+                            break;
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.FormField:
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.CE:
+                            // This text is always empty, so the error for a failed field read
+                            // names no value.
+                            System.String createdFieldText = "";
+                            try
+                            {
+                                this.dn = e.__n0fc594b1c5bd7c30c6eac959();
+                            }
+                            catch (System.Exception ex)
+                            {
+                                createdError = ((a.y.akj() 
+                                            + (ex.Message 
+                                            + (a.y.akk() 
+                                            + (createdFieldText + a.y.yt())))));
+                                this.dn = System.DateTime.MinValue;
+                            }
+                            break;
+                        default:
+                            createdError = (a.y.ajt() 
+                                        + (this.gl.Metadata.FolderCreatedDateOptions.ToString() + a.y.akm()));
+                            break;
+                    }
+                    // The alternate date from cz is only used in the um() mode.
+                    if ((((false == System.String.IsNullOrEmpty(createdError)) 
+                                && (null != this.cz) 
+                                && (ZLQ3L == a.y.um()))))
+                    {
+                        if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderCreatedDate, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
+                        {
+                            this.qPBhn = System.DateTime.MinValue;
+                            try
+                            {
+                                this.qPBhn = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                createdError = string.Empty;
+                            }
+                            catch (System.Exception ex)
+                            {
+                                this.qPBhn = System.DateTime.MinValue;
+                                createdError = ((a.y.akj() 
+                                            + (ex.Message 
+                                            + (a.y.akk() 
+                                            + (this.cz.MetadataSettings.AlternateFolderCreatedDate + a.y.akn())))));
+                            }
+                            // Even a successful alternate date leaves a message saying the
+                            // alternate value was used.
+                            if ((string.IsNullOrEmpty(createdError) == true))
+                            {
+                                createdError = ((a.y.ajn() 
+                                            + (this.cz.MetadataSettings.AlternateFolderCreatedDate + a.y.ako())));
+                                this.dj = true;
+                            }
+                        }
+                        else
+                        {
+                            this.dj = true;
+                            createdError = ((a.y.ajn() 
+                                        + (System.DateTime.Now.ToShortDateString() + a.y.ako())));
+                        }
+                    }
+                    if ((string.IsNullOrEmpty(createdError) == false))
+                    {
+                        if ((this.dj == true))
+                        {
+                            this.RHTEP = createdError;
+                        }
+                        else
+                        {
+                            this.RHTEP = jv(a.y.akp(), createdError);
+                            this.dg = true;
+                        }
+                    }
+                    // When dn is MinValue the created value is written as Unspecified and the kind
+                    // is then reset to Utc. A field value is written as Utc.
+                    if ((e.KsvQaZ().__n3bb7b983834f2523ff7a01f9() == true))
+                    {
+                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 createdColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ahl());
+                        if ((this.dn.CompareTo(System.DateTime.MinValue) == 0))
+                        {
+                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(createdColumn, this.qPBhn.ToString(a.y.akq()));
+                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                        }
+                        else
+                        {
+                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(createdColumn, this.dn.ToString(a.y.akq()));
+                        }
+                    }
+                }
+                else
+                {
+                    this.RHTEP = jv(a.y.akp(), createdError);
+                    this.dg = true;
+                }
+            }
+            if ((this.gl.Metadata.ImportFolderModifiedDate == true))
+            {
+                System.String modifiedValue = "";
+                System.String modifiedError = "";
+                this.dj = false;
+                this.dh = false;
+                this.GC4gBZ = "";
+                modifiedError = this.nZG2jZ(false, false);
+                if ((System.String.IsNullOrEmpty(modifiedError) == true))
+                {
+                    switch (this.gl.Metadata.FolderModifiedDateOptions)
+                    {
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Now:
+                            this.dp = System.DateTime.Now;
+                            break;
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.Manual:
+                            this.dp = System.DateTime.MinValue;
+                            try
+                            {
+                                this.dp = System.DateTime.Parse(this.gl.Metadata.FolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
+                            }
+                            catch (System.Exception ex)
+                            {
+                                modifiedError = ((a.y.akj() 
+                                            + (ex.Message 
+                                            + (a.y.akk() 
+                                            + (this.gl.Metadata.FolderModifiedDate + a.y.yt())))));
+                                this.dp = System.DateTime.Now;
+                            }
+                            break;
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.FromColumn:
+                            // Unlike the created date, a missing row leaves the modified date at
+                            // Now, while a parse failure sets it to MinValue.
+                            this.dp = System.DateTime.Now;
+                            if ((null != this.en))
+                            {
+                                if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderModifiedDate))
+                                {
+                                    modifiedValue = this.en[this.gl.Metadata.FolderModifiedDate].ToString();
+                                }
+                                else
+                                {
+                                    modifiedValue = System.DateTime.Now.ToString();
+                                    modifiedError = ((a.y.yo() 
+                                                + (this.gl.Metadata.FolderModifiedDate 
+                                                + a.y.yp())));
+                                }
+                                System.String modifiedFormat = (this.gl.Lookup.DateFormat 
+                                            + (a.y.zd() + this.gl.Lookup.TimeFormat));
+                                try
+                                {
+                                    if ((modifiedFormat.Trim() == string.Empty))
+                                    {
+                                        this.dp = System.DateTime.Parse(modifiedValue, System.Globalization.CultureInfo.CurrentCulture);
+                                    }
+                                    else
+                                    {
+                                        this.dp = System.DateTime.ParseExact(modifiedValue, modifiedFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
+                                    }
+                                }
+                                catch (System.Exception ex)
+                                {
+                                    modifiedError = ((a.y.ys() 
+                                                + (this.gl.Metadata.FolderModifiedDate 
+                                                + (a.y.akl() 
+                                                + (ex.Message 
+                                                + (a.y.zd() 
+                                                + Pelvera.Windows.Application.Text.StringFormat.Quotes(modifiedValue)))))));
+                                    this.dp = System.DateTime.MinValue;
+                                }
+                            }
+                            break;
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.FormField:
+                        case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.CE:
+                            System.String modifiedFieldText = "";
+                            try
+                            {
+                                this.dq = e.__nd0fc033fe0615cbd05cb88c8();
+                            }
+                            catch (System.Exception ex)
+                            {
+                                modifiedError = ((a.y.akj() 
+                                            + (ex.Message 
+                                            + (a.y.akk() 
+                                            + (modifiedFieldText + a.y.yt())))));
+                                this.dq = System.DateTime.MinValue;
+                            }
+                            break;
+                        default:
+                            modifiedError = (a.y.ajt() 
+                                        + (this.gl.Metadata.FolderModifiedDateOptions.ToString() + a.y.akr()));
+                            break;
+                    }
+                    if ((((false == System.String.IsNullOrEmpty(modifiedError)) 
+                                && (null != this.cz) 
+                                && (ZLQ3L == a.y.um()))))
+                    {
+                        if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderModifiedDate, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
+                        {
+                            this.dp = System.DateTime.MinValue;
+                            try
+                            {
+                                this.dp = System.DateTime.Parse(this.cz.MetadataSettings.AlternateFolderModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
+                                modifiedError = string.Empty;
+                            }
+                            catch (System.Exception ex)
+                            {
+                                this.dp = System.DateTime.MinValue;
+                                modifiedError = ((a.y.akj() 
+                                            + (ex.Message 
+                                            + (a.y.akk() 
+                                            + (this.cz.MetadataSettings.AlternateFolderModifiedDate + a.y.akn())))));
+                            }
+                            if ((string.IsNullOrEmpty(modifiedError) == true))
+                            {
+                                modifiedError = ((a.y.ajn() 
+                                            + (this.cz.MetadataSettings.AlternateFolderModifiedDate + a.y.aks())));
+                                this.dj = true;
+                            }
+                        }
+                        else
+                        {
+                            this.dj = true;
+                            modifiedError = ((a.y.ajn() 
+                                        + (System.DateTime.Now.ToShortDateString() + a.y.aks())));
+                        }
+                    }
+                    if ((string.IsNullOrEmpty(modifiedError) == false))
+                    {
+                        if ((this.dj == true))
+                        {
+                            this.em = modifiedError;
+                        }
+                        else
+                        {
+                            this.em = jv(a.y.akt(), modifiedError);
+                            this.dh = true;
+                        }
+                    }
+                    if ((e.KsvQaZ().__n3bb7b983834f2523ff7a01f9() == true))
+                    {
+                        __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedColumn = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.ua());
+                        if ((this.dq.CompareTo(System.DateTime.MinValue) == 0))
+                        {
+                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(modifiedColumn, this.dp.ToString(a.y.akq()));
+                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                        }
+                        else
+                        {
+                            this.gp.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+                            e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(modifiedColumn, this.dq.ToString(a.y.akq()));
+                        }
+                    }
+                }
+                else
+                {
+                    // When the settings check fails, the modified error is always flagged. The
+                    // created-date branch does the same.
+                    this.dh = true;
+                    this.em = jv(a.y.akt(), modifiedError);
+                }
+            }
+        }
+    }
+}

@@ -1,0 +1,1027 @@
+namespace nxZDiZ
+{
+    using System;
+    using System.Data;
+    using System.IO;
+    using System.Globalization;
+    using Pelvera.DocKIT.AllList;
+    using Pelvera.DocKIT.AllList.Updating.Model;
+    using Pelvera.Windows.Application.Usage;
+    using Pelvera.Windows.Application.Text;
+    using Pelvera.Windows.Application.Logging;
+    using Pelvera.SharePoint.Remoting.RequestManagement;
+
+    #region  j8osm 
+
+    public partial class j8osm : f , __nd696e69bc17857f94b8e2375.C0mct
+    {
+        /// <summary>
+        /// Runs every data row against the destination, one row at a time. Each row is read, its
+        /// action and folder options are worked out, the site is reopened only when the row's path
+        /// leaves the last site, and then the target object is processed. The loop runs only when
+        /// both checks in the opening condition pass. gkzB2Z is called once at the end, even when
+        /// no row ran.
+        /// </summary>
+        internal override void __nd4f19ef5d6c4534da34a22ef()
+        {
+            // Holds the URL of the last site that opened. An empty value makes the next row open a
+            // site again, so every failure path resets it to empty.
+            String previousSiteUrl = string.Empty;
+            String siteError = string.Empty;
+            String errorMessage = string.Empty;
+            
+            if ((  ((__n5c1e09783da1c7be7dfb7583())) && FTcjlZ()))
+            {
+                for (int  rowIndex = 0 ; rowIndex < fz ; rowIndex ++ )
+                {
+                    System.Data.DataRow row = null;
+                    // The per-row status fields are reset at the top of each pass so that a row's
+                    // result never carries the previous row's message or code.
+                    fh = a.y.adh();
+                    xmw2z = "";
+                        ff = "";
+                    bWxRE = 0;
+                    
+                    try
+                    {
+                        row = null;
+                        // Mode um with the batch file as lookup reads from the lookup source.
+                        // Modes ώ and Э read from the update-items source. Any other mode leaves
+                        // row null, and the row is then logged as unreadable.
+                        if ((ZLQ3L == 
+                        a.y.um() && 
+                         gl.IsBatchFileUsedAsLookupFile))
+                        {
+                            XPmaEZ = gl.Lookup.MetadataFile;
+                            // Each row is fetched as a one-row page, so Rows[0] is always the row
+                            // at rowIndex. A failed read is caught below and also leaves row null.
+                            gl.Lookup.ReadPage(rowIndex,1,false);
+                            row = gl.Lookup.axl.Rows[0];
+                        }
+                        else if ((ZLQ3L == 
+                         a.y.ώ() || ZLQ3L == 
+                         a.y.Э()))
+                        {
+                            XPmaEZ = gl.DestinationSite.TargetLibraryUrl.Trim();
+                            gl.UpdateItems.ReadPage(rowIndex,1,false);
+                            row = gl.UpdateItems.axz.Rows[0];
+                        }
+                       
+                    }
+                    catch (System.Exception xs)
+                    {
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                            a.y.xz(), 
+                            "nxZDiZ.ExecUpdateDataSource",
+                            xs.Message);
+                        // A failed read becomes a null row, so a bad row is logged and skipped
+                        // instead of ending the loop.
+                        row = null;
+                    }
+                    
+                    if ((row==null))
+                    {
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                            a.y.xz(), 
+                            "nxZDiZ.ExecUpdateDataSource",
+                            a.y.adj(),
+                            rowIndex.ToString());
+                    }
+                    else if ((!axb))
+                    {
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                            a.y.xz(), 
+                            "nxZDiZ.ExecUpdateDataSource",
+                            a.y.adk(),
+                            rowIndex.ToString());
+                            break;
+                    }
+                    else
+                    {
+                        ga = false;
+                        // Records which row is being worked, for the progress and status calls
+                        // further down.
+                        fc = rowIndex;
+                        rRgYy = string.Empty;
+                        B7msN = string.Empty;
+                        
+                        if ((ZLQ3L == a.y.um())) 
+                        {
+                                try
+                                {
+                                    gu = gl.Metadata.ReferenceColumn;
+                                    aAgrYZ = gl.Metadata.ActionColumn;
+                                    u0tZSZ = gl.Metadata.AttachmentColumn;
+
+                                    // Path and FileLoc are optional columns. A missing column or
+                                    // DBNull gives an empty string, never null.
+                                    if (row.Table.Columns.IndexOf("Path") != -1)
+                                    {
+                                        B7msN = (DBNull.Value.Equals(row["Path"])) ? "" : row["Path"].ToString();
+                                    }
+                                    if (row.Table.Columns.IndexOf("FileLoc") != -1)
+                                    {
+                                        rRgYy = (DBNull.Value.Equals(row["FileLoc"])) ? "" : row["FileLoc"].ToString();
+                                    }
+
+                                    // The reference value is read only when the reference option
+                                    // is on. When it is off, both gv and fj are cleared, so
+                                    // nothing from the previous row stays in them.
+                                    if (gl.Metadata.ReferenceOption)
+                                    {
+                                        fj = string.Empty;
+                                        if ( row.Table.Columns.IndexOf(gu) != -1)
+                                        {
+                                            gv = (DBNull.Value.Equals(row[gu])) ? "" : row[gu].ToString();
+                                            fj = gv;
+                                        }
+                                    }
+                                    else
+                                    {
+                                        gv = "";
+                                        fj = "";
+                                    }
+
+                                    // When the action or attachment column is absent, VVec4Z or
+                                    // G9UG9 keeps whatever the previous row set, because neither
+                                    // is reset for each row here.
+                                    if (gl.Metadata.MixedActionOption)
+                                    {
+                                        if (row.Table.Columns.IndexOf(aAgrYZ) != -1)
+                                        {
+                                            VVec4Z = (DBNull.Value.Equals(row[aAgrYZ])) ? "" : row[aAgrYZ].ToString();                                        
+                                        }
+                                    }
+                                    
+                                    if (gl.Metadata.AttachmentOption)
+                                    {
+                                        if (row.Table.Columns.IndexOf(u0tZSZ) != -1)
+                                        {
+                                            G9UG9 = (DBNull.Value.Equals(row[u0tZSZ])) ? "" : row[u0tZSZ].ToString();                                        
+                                        }
+                                    }
+                                }
+                                catch (System.Exception xs)
+                                {
+                                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                                        a.y.xz(), 
+                                        "nxZDiZ.ExecUpdateDataSource",
+                                        "Error On Reading Row Data for Path And FileLoc / Extra Field Columns : ",
+                                        xs.Message);
+                                }
+                     
+                                try
+                                {
+                                    
+                                    if (gl.Metadata.MixedActionOption)
+                                    {
+                                        // The version-suppress flag is cleared on every
+                                        // mixed-action row. Only the minor-version actions set it
+                                        // again, so it never carries over from an earlier row.
+                                        gl.FileOptions.VersionSuppressRequired=false;
+                                        // An empty action cell leaves gx as it was, so the row
+                                        // runs with the previous row's action.
+                                        if (!string.IsNullOrEmpty(VVec4Z))
+                                        {
+                                        // The match ignores case, because the text is lowered
+                                        // first. It is still exact otherwise, so extra spaces or
+                                        // unknown wording fall to None.
+                                        switch (VVec4Z.ToLower())
+                                        {    
+                                            case "retag":
+                                            case "retag selected (update tag)":
+                                            case "retag all (update tag)":
+                                                    gx = ItemActionOptions.Update;
+                                                    break;
+                                            case "retag na":
+                                            case "retag and transfer binary":
+                                                    gx = ItemActionOptions.UpdateOrCreate;
+                                                    break;
+                                            case "create new":
+                                            case "new":
+                                            case "create new only":
+                                                    gx = ItemActionOptions.CreateNew;
+                                                    break;
+                                            case "add new version":
+                                            case "add one version":
+                                                    gx = ItemActionOptions.OverwriteItem;
+                                                    break;
+                                            // Minor-version actions are run as Update with
+                                            // versioning suppressed, not as OverwriteItem.
+                                            case "add new minor version":
+                                            case "save as minor version":
+                                                gx = ItemActionOptions.Update;
+                                                gl.FileOptions.VersionSuppressRequired=true;
+                                                break;
+                                            case "delete":
+                                                    gx = ItemActionOptions.Delete;
+                                                    break;
+                                            case "delete attachments":
+                                                    gx = ItemActionOptions.DeleteAttachments;
+                                                    break;
+                                            default:
+                                                    gx = ItemActionOptions.None;
+                                                    break;
+                                        }
+                                        }
+                                    }
+                                    else
+                                    {
+                                    // With one action for all rows, the model's action is turned
+                                    // into the update action. OverwriteVersion becomes Update.
+                                    switch(gl.Metadata.ItemAction)
+                                    {
+                                            case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.CreateNew:
+                                                gx = ItemActionOptions.CreateNew;
+                                                break;
+                                            case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.UpdateOrCreate:
+                                                gx = ItemActionOptions.UpdateOrCreate;
+                                                break;
+                                            case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteItem:
+                                                gx = ItemActionOptions.OverwriteItem;
+                                                break;
+                                            case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.OverwriteVersion:
+                                                gx = ItemActionOptions.Update;
+                                                break;
+                                            case Pelvera.DocKIT.AllList.Updating.Model.ItemActionOptions.Delete:
+                                                gx = ItemActionOptions.Delete;
+                                                break;
+                                            default:
+                                                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                                                a.y.xz(), 
+                                                "nxZDiZ.ExecUpdateDataSource",
+                                                "Unable to Read 'Action Option' Value From Model, " +
+                                                "Action Option will Read from Common Property 'Action' Instead");
+                                                // When the model's action is not one of the known
+                                                // ones, the common Action property decides instead.
+                                                // Continue becomes Update and Delete becomes Delete.
+                                                // Anything else gives None.
+                                                switch (gl.VMq8UZ())
+                                                {
+                                                    case BaseActionType.Continue :
+                                                        gx = ItemActionOptions.Update;
+                                                        break;
+                                                    case BaseActionType.Delete :
+                                                        gx = ItemActionOptions.Delete;
+                                                        break;
+                                                    default :
+                                                        gx = ItemActionOptions.None;
+                                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                                                        a.y.xz(), 
+                                                        "nxZDiZ.ExecUpdateDataSource",
+                                                        "Action Option Value Obtained from Common Property 'Action'");
+                                                        break;
+                                                }
+                                                break;
+                                  }
+                                    }
+                                }
+                                catch (System.Exception xs)
+                                {
+                                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                                        a.y.xz(), 
+                                        "nxZDiZ.ExecUpdateDataSource",
+                                        "Action Option Read Error, Reason(s) : ",
+                                        xs.Message);
+                                }
+                        }
+                        else if (ZLQ3L == a.y.ώ() || ZLQ3L == a.y.Э() )
+                        {
+                                // Modes ώ and Э take the action from a fixed "Action" column. The
+                                // match to "Delete" is case-sensitive. Any other value, empty
+                                // included, becomes UpdateAll.
+                                VVec4Z = (DBNull.Value.Equals(row["Action"])) ? "" : row["Action"].ToString();
+                                if (VVec4Z=="Delete" )
+                                {
+                                    // ZISES picks a single Delete over DeleteAll.
+                                    if (ZISES)
+                                    {
+                                        gx = ItemActionOptions.Delete;
+                                    }
+                                    else
+                                    {
+                                        gx = ItemActionOptions.DeleteAll;
+                                    }
+                                }
+                                else
+                                {
+                                    gx = ItemActionOptions.UpdateAll;
+                                }
+                        }
+
+                        try
+                        {
+                            // Mode ώ always deletes folder items at once. The reference text is
+                            // not used to choose a delete style here.
+                            if (ZLQ3L == a.y.ώ())
+                            {
+                                if ((gx == ItemActionOptions.Delete || gx == ItemActionOptions.DeleteAll))
+                                {
+                                    gy = FolderDeleteOption.DeleteFolderItemsInstantly;
+                                }
+                            }
+                            else 
+                            { 
+                                // In the other modes the reference text gv doubles as the
+                                // folder-handling choice. For delete actions it picks gy, and an
+                                // unknown value falls back to deleting folder items at once.
+                                if ((gx == ItemActionOptions.Delete || gx == ItemActionOptions.DeleteAll))
+                                {
+                                    // The text labels do not match the enum names they map to. For
+                                    // example, "Delete Folder Items Later" maps to
+                                    // DeleteTopLevelItemsOnly. The mapping must be kept exactly as
+                                    // written.
+                                    if (gv=="Delete Folder Items Instantly")
+                                    {
+                                        gy = FolderDeleteOption.DeleteFolderItemsInstantly;
+                                    }
+                                    else if (gv=="Delete Folder Items Later")
+                                    {
+                                        gy = FolderDeleteOption.DeleteTopLevelItemsOnly;
+                                    }
+                                    else if (gv=="Delete Top-Level Non-Folder Items")
+                                    {
+                                        gy = FolderDeleteOption.DeleteFolderItems;
+                                    }
+                                    else if (gv=="Delete Item but Keep Folders Intact")
+                                    {
+                                        gy = FolderDeleteOption.DeleteItemButKeepFoldersIntact;
+                                    }
+                                    else
+                                    {
+                                        gy = FolderDeleteOption.DeleteFolderItemsInstantly;
+                                    }
+                                }
+                                else if (gv=="Delete Folder Items Instantly")
+                                {
+                                    gl.FolderOptions.ProcessAllFolders = true;
+                                    gl.FolderOptions.ProcessFolderItems = true;
+                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    gl.FolderOptions.ProcessTopLevelOnly = false;
+                                }
+                                else if (gv=="Delete Folder Items Later")
+                                {
+                                    gl.FolderOptions.ProcessTopLevelFolderOnly = true;
+                                    gl.FolderOptions.ProcessTopLevelOnly = true;
+                                    gl.FolderOptions.ProcessAllFolders = false;
+                                    gl.FolderOptions.ProcessFolderItems = false;
+                                }
+                                else if (gv=="Delete Top-Level Non-Folder Items")
+                                {
+                                    gl.FolderOptions.ProcessAllFolders = true;
+                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    gl.FolderOptions.ProcessTopLevelOnly = false;
+                                    gl.FolderOptions.ProcessFolderItems = false;
+                                }
+                                else if (gv=="Delete Item but Keep Folders Intact")
+                                {
+                                    gl.FolderOptions.ProcessFolderItems = true;
+                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    gl.FolderOptions.ProcessTopLevelOnly = false;
+                                    gl.FolderOptions.ProcessAllFolders = false;                                
+                                }
+                                else
+                                {
+                                    gl.FolderOptions.ProcessAllFolders = true;
+                                    gl.FolderOptions.ProcessFolderItems = true;
+                                    gl.FolderOptions.ProcessTopLevelFolderOnly = false;
+                                    gl.FolderOptions.ProcessTopLevelOnly = false;
+                                }								
+                            }
+                        }
+                        catch (System.Exception xs)
+                        {
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                                a.y.xz(), 
+                                "nxZDiZ.ExecUpdateDataSource",
+                                "Folder Options Read Error, Reason(s) : ",
+                                xs.Message);
+                        }
+                        
+                        try
+                        {
+                            // Reading row["Path"] throws when the column is absent. That failure
+                            // is only logged, and gi keeps its previous value.
+                            gi = (DBNull.Value.Equals(row["Path"])) ? "" : row["Path"].ToString();
+                            // ka turns the raw path into the form used for the site and target
+                            // matching below.
+                            gi = ka(gi);
+                            fi = gi;
+                            fe = gi;
+                            eaBt();
+                            
+                            // A row with an empty path is logged and skipped before any site is
+                            // opened.
+                            if ((DBNull.Value.Equals(gi) || (string.IsNullOrEmpty(gi))))
+                            {
+                                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                                a.y.xz(), 
+                                "nxZDiZ.ExecUpdateDataSource",
+                                a.y.aeg(),
+                                rowIndex.ToString());                                
+                                continue;
+                            }
+                        }
+                        catch (System.Exception xs)
+                        {
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                                a.y.xz(), 
+                                "nxZDiZ.ExecUpdateDataSource",
+                                "Error On Reading Row Data for Path, ",
+                                xs.Message);
+                        }
+                        
+                        // fe and fi are set to the row's path again here, because the reset above
+                        // is skipped when the path read fails.
+                        fd = a.y.aei();
+                        fe = gi;
+                        fi = gi;
+
+                        // The site is reopened only when there is no previous site, or when the
+                        // path is neither equal to the previous site URL (ignoring case) nor
+                        // matched by the previous URL followed by the pattern from aej. Rows under
+                        // the same site reuse the open connection.
+                        if ((previousSiteUrl == string.Empty || ((string.Compare(previousSiteUrl, gi, true, CultureInfo.InvariantCulture) != 0)
+                            && (!Pelvera.Windows.Application.Text.StringFormat.IsLike(gi.ToLower(), previousSiteUrl.ToLower() + a.y.aej())))))
+                        {
+                            siteError = string.Empty;
+                            try
+                            {
+                                // The earlier site object is finished with zXsbXZ and disposed
+                                // before the next one opens, so only one site object is held at a
+                                // time.
+                                if (gp != null)
+                                {
+                                    zXsbXZ(gq,cq);                                                 
+                                    gp.Dispose();
+                                    gp = null;
+                                }
+                                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
+                                eaBt();
+                                // A new request context is built for each site change. It is told
+                                // whether to use the client object model API before the site is
+                                // opened.
+                                gk = new __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94(
+                                    cq
+                                    , cr(), IpjYiZ 
+                                    , gl.DestinationSite.Provider, null);
+                                    gk.__nbe77dc7caabf86a53b982f21(gl.DestinationSite.UseCsomApi);
+                                    
+                                    // wcqjtZ opens the site for the path. On failure it returns
+                                    // null and may put a reason into siteError.
+                                    gp = wcqjtZ(gi,gk,ref siteError);
+                                    if ((gp != null))
+                                    {
+                                        // Mode ώ resolves the key field straight away. The other
+                                        // modes run JUpVEZ first and call jwXnRZ only when gt is
+                                        // still empty after it.
+                                        if (ZLQ3L == a.y.ώ())
+                                        {
+                                            ir(gp);
+                                            jwXnRZ();
+                                            ResolveKeyField();
+                                        }
+                                        else 
+                                        {
+                                            gt = "";
+                                            ir(gp);
+                                            JUpVEZ();
+                                            if (string.IsNullOrEmpty(gt) )
+                                            {
+                                                jwXnRZ();
+                                            }
+                                            ResolveKeyField();
+                                            // For any action other than CreateNew, the key field
+                                            // must match the reference column gu. When it does not
+                                            // match, it is looked up again by name through hu.
+                                            if ((gx != ItemActionOptions.CreateNew))
+                                            {
+                                                if ((RkN6QZ == null || string.Compare(gu, RkN6QZ.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0))
+                                                {
+                                                    // When the default key is "Reference" but the
+                                                    // reference column name is just the placeholder
+                                                    // "reference column", reference matching is turned
+                                                    // off for the rest of the run instead of looking the
+                                                    // column up.
+                                                    if ((RkN6QZ != null && RkN6QZ.d6vDpZ() == "Reference" && string.Compare(gu, "reference column", true, CultureInfo.InvariantCulture) == 0))
+                                                    {
+                                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                                                        a.y.xz(), 
+                                                        "nxZDiZ.ExecUpdateDataSource",
+                                                        "No Reference Column Found and Duplicate Test Option was Set to Reference" );
+                                                        gl.Metadata.ReferenceOption = false;
+                                                    }
+                                                    else
+                                                    {
+                                                        RkN6QZ = hu(gu);
+                                                    }
+                                                }
+                                            }
+                                        }
+                                        
+                                        // Without a key field the row fails with code -700 and the
+                                        // loop moves to the next row. previousSiteUrl is not
+                                        // updated here, so the next row tries to open the site
+                                        // again.
+                                        if ((RkN6QZ != null))
+                                        {
+                                            gu = RkN6QZ.ytPx1Z();
+                                            gw = RkN6QZ.d6vDpZ();
+                                            if ((RkN6QZ.__ncf41e033f3c781e2bc94b62d()))
+                                            {
+                                                RkN6QZ.__n35d335074b2cd36341ea26db(cn);
+                                            }
+                                        }
+                                        else
+                                        {
+                                            bWxRE = -700;
+                                            xmw2z = "";
+                                            ff = "There was encountered a problem in reading column on the list. Verify that the column is present and it's internal name is correct.";
+                                            fo++;
+                                            ZmeCY();
+                                            ji();
+                                            continue;
+                                        }
+                                        
+                                        CwoPMZ();
+                                        // The site's own URL is remembered here, not the row path.
+                                        // Later rows are compared against this URL.
+                                        previousSiteUrl = gp.__na125081a0ea7a5c88b26f709(); // To Remember Url
+                                        fi = gp.__na125081a0ea7a5c88b26f709();
+                                        FgEbh(gp);
+                                        fe = gi;
+                                        fh = a.y.adh();
+                                        xmw2z = "";
+                                        ff = "";
+                                        bWxRE = 0;
+                                        XqWYD();
+                                        jd();
+                                    }
+                                    else
+                                    {
+                                        // A null site gets a fallback reason when wcqjtZ gave
+                                        // none, so the status never shows an empty error.
+                                        errorMessage = string.IsNullOrEmpty(siteError) ? "Unable to Ascertain Reason that led to Failure" : siteError;
+                                        previousSiteUrl = string.Empty;
+                                        bWxRE = -700;
+                                        xmw2z = errorMessage;
+                                        ff = "Site or Folder not Found";
+                                        fo++;
+                                        ji();
+                                        ZmeCY();
+                                        continue;
+                                    }
+                            }
+                            catch (System.Exception xs)
+                            {
+                                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                                a.y.xz(), 
+                                "nxZDiZ.ExecUpdateDataSource",
+                                a.y.aep(),
+                                xs.Message);                                                           
+                                // Any exception while opening the site is handled like a missing
+                                // site. The row is marked -700, counted in fo, and skipped.
+                                previousSiteUrl = string.Empty;
+                                bWxRE = -700;
+                                xmw2z = xs.Message;
+                                ff = "Site or Folder not Found";                                
+                                fo++;
+                                ji();
+                                ZmeCY();
+                                continue;
+                            }
+                            // This call runs only on the path that succeeded. Every failure path
+                            // leaves the loop with continue before it is reached.
+                            TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                        }
+                        // GetTargetObject returns null when the path does not resolve on the open
+                        // site. fm receives the kind of object that was found.
+                        fl = GetTargetObject(gi,row,ref fm);
+                        if ((fl == null))
+                        {
+                            // if folder not exists then fl will be null
+                            if ((ZLQ3L == a.y.ώ()))
+                            {
+                                previousSiteUrl = string.Empty;
+                                bWxRE = -700;
+                                xmw2z = "Unable to create Folders on Destination because Action was set to Delete ";
+                                ff = "Target Folder does not Exist For Deletion";
+                                ZmeCY();
+                                continue;
+                            }
+                            else if ((gx == ItemActionOptions.CreateNew || gx == ItemActionOptions.UpdateOrCreate  || gx == ItemActionOptions.OverwriteItem || axc) )
+                            {
+                                string folderUrl = string.Empty;
+                                // When the site is at the server root, the folder URL is the row
+                                // path with the root prefix removed. Otherwise the site's relative
+                                // URL is put in front of the rest of the path beyond the site URL.
+                                // This assumes the path starts with that prefix.
+                                if (string.Equals(gp.__n3a21fcf66279c01ec0056d00(), "/", StringComparison.InvariantCultureIgnoreCase))
+                                {
+                                    folderUrl = gi.Substring(gp.KsvQaZ().__n35486bd99d56c30be7b46863().Length);
+                                }
+                                else
+                                {
+                                    folderUrl =  gp.__nd6920f26fbc576f9aa67dc63() + gi.Substring(gp.__na125081a0ea7a5c88b26f709().Length);
+                                }
+                                // One trailing slash is removed so the folder lookup gets a URL
+                                // with no empty last segment.
+                                if (folderUrl.EndsWith("/"))
+                                {
+                                    folderUrl = folderUrl.Substring(0,folderUrl.LastIndexOf("/"));
+                                }
+                                __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = gp.Ifpm9(folderUrl);
+                                if (!folder.__ncaf97de34d89f8a7e0b0c006()) // if not avail then create
+                                {
+                                    // When folder creation is off, fl stays null and the row goes
+                                    // on to processing with a null target.
+                                    if ((gl.FolderOptions.CreateUnavailableFolders) ) 
+                                    {
+                                        if (!(jo(ref folder )))
+                                        {
+                                            bWxRE = -2;
+                                            xmw2z = "Unable to Create Folders along the Specified Path";
+                                            ff = "Folders not Available in Path";
+                                            ZmeCY();                                           
+                                            folder.Dispose();
+                                            folder = null;
+                                            continue;
+                                        }
+                                        // The folder just created is cached as the current target,
+                                        // in the same fields GetTargetObject reads. A following
+                                        // row with the same path then reuses it.
+                                        gc = folder;
+                                        x1MoG = RemoteObjectType.SourceFolder;        
+                                        fl = folder;
+                                        fm = RemoteObjectType.SourceFolder;
+                                    }
+                                }
+                            }
+                        }
+                        
+                        // In mode um a target that is still missing is reported as a missing
+                        // delete folder. The code is -2 here, unlike the -700 used in mode ώ.
+                        if (ZLQ3L == a.y.um() && fl == null)
+                        {
+                            bWxRE = -2;
+                            xmw2z = "Unable to create Folders on Destination because Action was set to Delete ";
+                            ff = "Target Folder does not Exist For Deletion";
+                            ZmeCY();
+                        }
+                        else if (ProcessTargetObject(fl,fm))
+                        {
+                            try
+                            {
+                                if (zU60U == UpdateResult.Complete ||  zU60U == UpdateResult.DoneWithoutReport )
+                                {
+                                    // DoneWithoutReport with HFGYp above zero is reported as
+                                    // completed with errors, and not as success.
+                                    if (HFGYp > 0 && zU60U == UpdateResult.DoneWithoutReport)
+                                    {
+                                        ff = "Completed With Errors";
+                                    }
+                                    else
+                                    {
+                                        ff = "Completed Successfully";
+                                    }
+                                }
+                                else if (zU60U == UpdateResult.CouldntContinue ) 
+                                {
+                                    ff = "Completed With Errors";
+                                }
+                                else if (zU60U == UpdateResult.InCompleteByEvalLimit ) 
+                                {
+                                    ff = "Job InComplete.. Evaluation Period Expired";
+                                }
+                                else if (zU60U == UpdateResult.InCompleteByCancellation ) 
+                                {
+                                    ff = "Job InComplete.. Interrupted By User";
+                                }
+                                
+                                ga = true;
+                                j1TU1Z = 100;
+                                fy++;
+                                eaBt();
+                                ji();
+                                // An expired evaluation period or a user cancel stops the whole
+                                // run after this row's status is written.
+                                if ( zU60U == UpdateResult.InCompleteByEvalLimit || zU60U == UpdateResult.InCompleteByCancellation)
+                                {
+                                    break;    
+                                }
+                            }
+                            catch (System.Exception xs)
+                            {
+                    
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                            a.y.xz(), 
+                            "nxZDiZ.ExecUpdateDataSource",
+                            "Problem in Completing Write OP, Reason(s) : ",
+                            xs.Message);                            
+                            
+                            }
+                        }
+                     }   
+                }
+            }
+            gkzB2Z();
+        }
+        
+        #region  Utility  Methods
+		
+		/// <summary>
+		/// Picks the key field on the open site. When the counter method returns 1 the field is
+		/// looked up by the name "Reference". Otherwise the two names from tv and adf are tried in
+		/// turn. The result is null when no field is found or a lookup throws.
+		/// </summary>
+		private void ResolveKeyField()
+        {
+            try
+            {
+                RkN6QZ = null;
+                if (gp.__n44743630dc4ac83e8f128480() == 1)
+                {
+                    RkN6QZ = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415("Reference"); 
+                }
+                else
+                {
+                    RkN6QZ = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.tv());
+                    if ((RkN6QZ == null))
+                    {
+                        RkN6QZ = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.adf());
+                    }
+                }
+            }
+            catch(System.Exception xs)
+            {
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                    a.y.xz(),
+                    "nxZDiZ.j8osm.lksValList",
+                    xs.Message);
+            }
+        }
+        
+        /// <summary>
+        /// Resolves a row path to a list, folder or item on the open site. The last path and its
+        /// result are cached in gb, gc and x1MoG, so repeated rows do not query again. A path equal
+        /// to the site URL, ignoring case and trailing slashes, resolves to the list itself.
+        /// </summary>
+        private object GetTargetObject(String path, DataRow row,ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType)
+        {
+            object result = null;
+            string targetPath = path.Trim();
+            // All trailing slashes are removed so that "a/b/" and "a/b" hit the same cache entry.
+            targetPath = targetPath.TrimEnd("/".ToCharArray());
+
+            if ((gp != null))
+            {
+                remoteObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown;
+                // The cache is compared ignoring case. When the path matches, the cached object
+                // and its kind are returned without any call to the server.
+                if ((gb == string.Empty || string.Compare(gb,targetPath,true, CultureInfo.InvariantCulture) != 0))
+                {
+                    if ((string.Equals(gp.__na125081a0ea7a5c88b26f709().Trim(), targetPath.Trim().TrimEnd("/".ToCharArray()), StringComparison.InvariantCultureIgnoreCase)))
+                    {
+                        remoteObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList;
+                        gb = targetPath;
+                        result = gp;
+                        x1MoG = remoteObjectType;
+                        gc = result;
+                    }
+                    else
+                    {
+                        gb = targetPath;
+                        result = gp.__n86160922911807d518cf89cb(targetPath,ref remoteObjectType);  
+                        x1MoG = remoteObjectType;
+                        gc = result;
+                    }
+                }
+                else
+                {
+                    result = gc;
+                    remoteObjectType = x1MoG;
+                }
+
+                // In mode um a list or folder target can widen the action. "Delete Folder Items
+                // Later" turns any action except Delete into UpdateAll. The value "r, ar" turns
+                // Delete into DeleteAll and anything else into UpdateAll. gi is also set to the
+                // trimmed path.
+                if ((ZLQ3L == a.y.um()))
+                {
+                    if (remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList || remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder  )
+                    {
+                        if (!string.IsNullOrEmpty(gv) && gx != ItemActionOptions.CreateNew)
+                        {
+                            gi = targetPath;
+                            if (gv == "Delete Folder Items Later")
+                            {
+                                if (gx != ItemActionOptions.Delete)
+                                {
+                                    gx = ItemActionOptions.UpdateAll;
+                                }
+                            }
+                            else if (gv == "r, ar")
+                            {
+                                if (gx == ItemActionOptions.Delete)
+                                {
+                                    gx = ItemActionOptions.DeleteAll;
+                                }
+                                else
+                                {
+                                    gx = ItemActionOptions.UpdateAll;
+                                }
+                            }
+                        }
+                    }
+                }
+            }
+            
+            return result;
+        }
+        
+        /// <summary>
+        /// Replaces the result with the folder's own item, but only when the folder exists.
+        /// Otherwise returnValue and the kind are left unchanged. It always returns true, even
+        /// after an exception.
+        /// </summary>
+        private bool ResolveFolderItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, ref object returnValue, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType targetObjectType)
+        {
+            try
+            {
+                if ((folder != null && folder.__ncaf97de34d89f8a7e0b0c006()))
+                {
+                    returnValue = folder.__ndf5894248ff3adc33abd630f();                   
+                    targetObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem;
+                }
+                
+            }
+            catch(System.Exception xs)
+            {
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                    a.y.xz(),
+                    "nxZDiZ.j8osm.rQvD9Z1",
+                    xs.Message);
+            }
+            return true;
+        }
+        
+        /// <summary>
+        /// Finds the folder that belongs to the target and, when the row gives FileLoc, moves to a
+        /// subfolder under it. It then finds the item by key value and runs the update. It returns
+        /// false only when that subfolder cannot be created. Otherwise it sets zU60U and returns
+        /// true.
+        /// </summary>
+        internal bool ProcessTargetObject(object targetResult, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType)
+        {
+            Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType = remoteObjectType;
+            object result = null;
+		  	__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = null;
+
+            fj = gv;
+					// A target of any other kind leaves folder null, and the code below then uses
+					// folder without checking for null.
+					if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList )
+					{            
+						__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list = targetResult as __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;	
+						folder = list.TsD6oZ();         
+                        fi = folder.__na125081a0ea7a5c88b26f709();
+					}
+					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder )
+					{            
+						folder = targetResult as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;	
+						fi = folder.__na125081a0ea7a5c88b26f709();
+					}	
+					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
+					{            
+						__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = targetResult as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;	
+						folder = item.xmaZdZ().TsD6oZ();					
+					    fi = folder.__na125081a0ea7a5c88b26f709();
+            }
+
+					// FileLoc is relative to the resolved folder and is joined on with "/". A
+					// missing subfolder is always created here, without checking
+					// CreateUnavailableFolders.
+					if (!string.IsNullOrEmpty(rRgYy))
+					{
+						String subFolderUrl = string.Empty;
+
+						subFolderUrl = string.Concat(folder.RelativeUrl, "/", rRgYy);                               
+						folder = gp.Ifpm9(subFolderUrl);
+						if ((!folder.__ncaf97de34d89f8a7e0b0c006()))
+						{
+							if ((!jo(ref folder)))
+							{
+								bWxRE = -2;
+								xmw2z = a.y.acz();
+								ff = "Folders not Available in Path";
+								ZmeCY();                        
+								folder.Dispose();
+								folder = null;
+								return false;
+							}
+						}                
+					}    
+                                                					
+                    // Mode ώ works on the resolved target directly. The other modes look the item
+                    // up by the key field value under the folder, so objectType is reset to
+                    // Unknown first.
+                    if (ZLQ3L == a.y.ώ())
+                    {
+                        result = targetResult;
+                    }
+                    else
+                    {
+                        objectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown;        
+                        String fieldValue = hv(RkN6QZ,gv);                    
+                        result = folder.vcnxQZ(fieldValue, ref objectType, Pelvera.SharePoint.Remoting.SPViewScope.Default);
+                    }
+                    
+                    // CreateNew, or a failed lookup, falls back to the folder's own item. When the
+                    // folder does not exist the kind stays Unknown, and ApplyUpdateProcess then
+                    // reports the folder as missing.
+                    if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown || 
+                        gx == ItemActionOptions.CreateNew)
+                    {
+                        ResolveFolderItem(folder,ref result,ref objectType);
+                    }
+                    ApplyUpdateProcess(objectType,result);
+                   
+                    // The outcome is checked in order: failure flag aww, then cancel flag awx,
+                    // then the evaluation limit. Only when all three pass is the result Complete.
+                    if ((!aww ))
+                    {
+                        zU60U = UpdateResult.CouldntContinue;
+                    }
+                    else if (awx)
+                    {
+                        zU60U = UpdateResult.InCompleteByCancellation;
+                    }
+                    else if (!EvalRestrictor.CanAllowFileImport)
+                    {
+                        zU60U = UpdateResult.InCompleteByEvalLimit;
+                    }
+                    else
+                    {
+                        zU60U = UpdateResult.Complete;
+                    }
+                    return true;
+            
+        }
+        
+        /// <summary>
+        /// Sends the action to the folder handler for lists and folders, or to the item handler for
+        /// single items. The object passed in is disposed afterwards. An Unknown target is reported
+        /// as a missing folder with code -702.
+        /// </summary>
+        private void ApplyUpdateProcess(Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType, object targetResult)
+        {
+			__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = null;
+		
+            try
+            {
+            	if (remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList || remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder  )
+                {
+                    // For a list, the handler works on the list's root folder from the open site,
+                    // not on the object that was passed in.
+                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.TsD6oZ() : (targetResult as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a );
+                    jp( gx,folder,true,true);                        
+                    if (folder != null)
+                    {
+                        folder.Dispose();
+                        folder = null; 
+                    }
+                }
+                else if ( remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem) 
+                {
+                    item = targetResult as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                    SLnl6Z(gx,item,gi);                                              
+                    
+                    if (item != null)
+                    {
+                        item.Dispose();
+                        item = null; 
+                    }
+                }
+                else if ( remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown )
+                {
+                    bWxRE = -702;
+                    xmw2z = "Target Folder Not Found on Destination. Use Options To Specify Unavailable Folders to be Created";
+                    ff = "Folder not Available on Destination";
+                    ZmeCY();
+                    eaBt();
+                }
+            }
+            catch(System.Exception xs)
+            {
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
+                    a.y.xz(),
+                    "nxZDiZ.j8osm.ApplyUpdateProcess",
+                    xs.Message);
+            }
+        }
+        #endregion
+
+    }
+
+    #endregion
+}

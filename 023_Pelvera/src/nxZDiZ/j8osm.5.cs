@@ -1,0 +1,915 @@
+using System;
+using System.Collections;
+using System.Data;
+using System.Globalization;
+using Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;
+using Pelvera.DocKIT.Controls;
+using Pelvera.Windows.Application.Logging;
+using Pelvera.Windows.Application.Text;
+
+namespace nxZDiZ
+{
+	public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+	{
+		/// <summary>
+		/// Applies folder metadata for one item from its matching spreadsheet row: content type,
+		/// row-driven values, created/modified dates, authors, approval status, then any mapped
+		/// columns of two further types. Each step appends its errors to LzuhVZ and raises ubryP,
+		/// so errors from earlier steps are kept rather than replaced.
+		/// </summary>
+		private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		{
+			DataRow[] array = null;
+			// Only the first matching row is used from here on; any other matches for the same
+			// item are ignored.
+			array = AfjeB(e.__na125081a0ea7a5c88b26f709());
+			// Both branches pick the row the same way; only this branch also passes the row to
+			// R18Bs before kp runs.
+			if (ZLQ3L == b.y.aec())
+			{
+				if (array != null && array.Length != 0)
+				{
+					hi = true;
+					it = array[0];
+					R18Bs(it);
+				}
+				else if (ooBIY != null)
+				{
+					hi = false;
+					ubryP = true;
+				}
+				kp(KUZEz, hu, 0.0, hv, Rvpqe, hx, "", WEw05, hw, qnBPAZ, AXP7rZ, true);
+			}
+			else
+			{
+				if (array != null && array.Length != 0)
+				{
+					hi = true;
+					it = array[0];
+				}
+				else if (ooBIY != null)
+				{
+					hi = false;
+					ubryP = true;
+				}
+				kp(KUZEz, hu, 0.0, hv, Rvpqe, hx, "", WEw05, hw, qnBPAZ, AXP7rZ, true);
+			}
+			kq(e);
+			// For a delete action none of the metadata is applied; only the row lookup, kp and kq
+			// run.
+			if (gz != ItemActionOptions.Delete)
+			{
+				if (gn.__n092b58ae8835945738faf618() == b.y.Ћ())
+				{
+					Hd6Am(e);
+				}
+				else if (hd != null)
+				{
+					gn.Metadata.FolderContentTypeOption = hd.MetadataSettings.FolderContentTypeOption;
+					gn.Metadata.FolderContentType = hd.MetadataSettings.FolderContentType;
+					Hd6Am(e);
+				}
+				if (hi && it != null)
+				{
+					string value = string.Empty;
+					value = PZzPXZ(e, it, out hh);
+					LzuhVZ = lf(LzuhVZ, value);
+					ubryP = (ubryP || LzuhVZ != string.Empty);
+				}
+				if (ZLQ3L == b.y.Ћ())
+				{
+					ApplyFolderDateMetadata(e);
+				}
+				else if (hd != null)
+				{
+					gn.Metadata.ImportFolderCreatedDate = hd.MetadataSettings.ImportFolderCreatedDate;
+					gn.Metadata.FolderCreatedDateOptions = hd.MetadataSettings.FolderCreatedDateOptions;
+					gn.Metadata.FolderCreatedDate = hd.MetadataSettings.FolderCreatedDate;
+					gn.Metadata.ImportFolderModifiedDate = hd.MetadataSettings.ImportFolderModifiedDate;
+					gn.Metadata.FolderModifiedDateOptions = hd.MetadataSettings.FolderModifiedDateOptions;
+					gn.Metadata.FolderModifiedDate = hd.MetadataSettings.FolderModifiedDate;
+					ApplyFolderDateMetadata(e);
+				}
+				if (ZLQ3L == b.y.Ћ())
+				{
+					mq(e);
+				}
+				else if (hd != null)
+				{
+					gn.Metadata.ImportFolderCreatedBy = hd.MetadataSettings.ImportFolderCreatedBy;
+					gn.Metadata.FolderCreatedByOptions = hd.MetadataSettings.FolderCreatedByOptions;
+					gn.Metadata.FolderCreatedBy = hd.MetadataSettings.FolderCreatedBy;
+					// The folder modified-by import flag is taken from the file setting
+					// ImportFileModifiedBy, not a folder one, so the folder setting has no effect
+					// on this path.
+					gn.Metadata.ImportFolderModifiedBy = hd.MetadataSettings.ImportFileModifiedBy;
+					gn.Metadata.FolderModifiedByOptions = hd.MetadataSettings.FolderModifiedByOptions;
+					gn.Metadata.FolderModifiedBy = hd.MetadataSettings.FolderModifiedBy;
+					mq(e);
+				}
+				// Approval state is reset per item so a message or warning from the previous item
+				// cannot carry over.
+				itg8QZ = "";
+				hn = false;
+				qsvqbZ = false;
+				if (ZLQ3L == b.y.Ћ())
+				{
+					itg8QZ = na(true, gr);
+				}
+				else if (hd != null)
+				{
+					itg8QZ = na(true, gr);
+					gn.Metadata.FolderContentApprovalStatus = hd.MetadataSettings.FolderContentApprovalStatus;
+					gn.Metadata.FolderContentApprovalStatusColumnName = hd.MetadataSettings.FolderContentApprovalStatusColumnName;
+					gn.Metadata.FolderApproverCommentsOption = hd.MetadataSettings.FolderApproverCommentsOption;
+					gn.Metadata.FolderContentApprovalStatusComment = hd.MetadataSettings.FolderContentApprovalStatusComment;
+				}
+				try
+				{
+					// A non-empty result from na means approval could not be set up; that text is
+					// reported as a warning and the status switch is skipped.
+					if (itg8QZ == "")
+					{
+						switch (gn.Metadata.FolderContentApprovalStatus)
+						{
+						case MetadataContentApprovalStatusOptions.Pending:
+							itg8QZ = "";
+							iu = SPContentApprovalStatusType.Pending;
+							iv = "";
+							break;
+						// When the status comes from a row column and there is no matching row,
+						// itg8QZ stays empty and iu keeps whatever value it already had.
+						case MetadataContentApprovalStatusOptions.MatchingValues:
+							if (array != null && array.Length != 0)
+							{
+								if (ooBIY.Columns.Contains(gn.Metadata.FolderContentApprovalStatusColumnName))
+								{
+									itg8QZ = mv(array[0][gn.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
+								}
+								else
+								{
+									itg8QZ = b.y.aek() + gn.Metadata.FolderContentApprovalStatusColumnName + b.y.ael();
+								}
+								iv = "";
+							}
+							break;
+						default:
+							itg8QZ = "";
+							iu = gn.Metadata.FolderContentApprovalStatus;
+							iv = "";
+							break;
+						}
+						// Comments are only set for non-pending statuses; Pending has already
+						// cleared iv.
+						if (gn.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.Pending)
+						{
+							switch (gn.Metadata.FolderApproverCommentsOption)
+							{
+							case MetadataApproverCommentOptions.DoNotUpdate:
+								iv = "";
+								break;
+							case MetadataApproverCommentOptions.MatchingColumn:
+								if (array != null && array.Length != 0 && ooBIY.Columns.Contains(gn.Metadata.FolderContentApprovalStatusComment))
+								{
+									iv = array[0][gn.Metadata.FolderContentApprovalStatusComment].ToString();
+								}
+								break;
+							default:
+								iv = nb(gn.Metadata.FolderContentApprovalStatusComment, true);
+								break;
+							}
+						}
+						// A failure to resolve the status falls back to the alternate status from
+						// hd. Unless the alternate equals the value from adz, it is resolved the
+						// same way; hn marks that a fallback was used, so the message is kept as
+						// plain status text rather than being reported as a warning. hd is read
+						// here without a null check.
+						if (!string.IsNullOrEmpty(itg8QZ))
+						{
+							if (!string.Equals(hd.MetadataSettings.AlternateFolderContentApprovalStatus, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
+							{
+								itg8QZ = mv(hd.MetadataSettings.AlternateFolderContentApprovalStatus, true);
+								if (string.IsNullOrEmpty(itg8QZ))
+								{
+									hn = true;
+									itg8QZ = b.y.aeo() + hd.MetadataSettings.AlternateFolderContentApprovalStatus + b.y.agt();
+								}
+							}
+							else
+							{
+								hn = true;
+								if (gr.__n1c5b1d8e326d96069b1abf1a())
+								{
+									itg8QZ = b.y.agu();
+								}
+								else
+								{
+									itg8QZ = b.y.agv();
+								}
+							}
+						}
+						// Only errors that have no fallback are turned into a warning and flagged
+						// through qsvqbZ.
+						if (!string.IsNullOrEmpty(itg8QZ) && !hn)
+						{
+							itg8QZ = lf(b.y.agw(), itg8QZ);
+							qsvqbZ = true;
+						}
+					}
+					else
+					{
+						itg8QZ = lf(b.y.agw(), itg8QZ);
+						qsvqbZ = true;
+					}
+				}
+				catch (Exception ex)
+				{
+					ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.agx(), new object[]
+					{
+						b.y.agy(),
+						ex.Message
+					});
+				}
+				// Each of the two passes below runs only when at least one mapped column in hd has
+				// the matching type name; tgfWZ and Y3zlt then append any errors to the same
+				// LzuhVZ.
+				bool flag = false;
+				if (hd != null)
+				{
+					foreach (MappingColumns mappingColumns in hd.ColumnMapping.Columns)
+					{
+						if (string.Equals(mappingColumns.type, b.y.agz(), StringComparison.InvariantCultureIgnoreCase))
+						{
+							flag = true;
+							break;
+						}
+					}
+				}
+				if (flag)
+				{
+					string value2 = string.Empty;
+					value2 = tgfWZ(e, it, out hh);
+					LzuhVZ = lf(LzuhVZ, value2);
+					ubryP = (ubryP || LzuhVZ != string.Empty);
+				}
+				bool flag2 = false;
+				if (hd != null)
+				{
+					foreach (MappingColumns mappingColumns2 in hd.ColumnMapping.Columns)
+					{
+						if (string.Equals(mappingColumns2.type, b.y.aha(), StringComparison.InvariantCultureIgnoreCase))
+						{
+							flag2 = true;
+							break;
+						}
+					}
+				}
+				if (flag2)
+				{
+					string value3 = string.Empty;
+					value3 = Y3zlt(e, it, out hh);
+					LzuhVZ = lf(LzuhVZ, value3);
+					ubryP = (ubryP || LzuhVZ != string.Empty);
+				}
+			}
+			array = null;
+		}
+
+		private void CheckRequiredAttributes(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		{
+			// Ends the accumulated error text with a separator before adding required-column
+			// errors.
+			if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(b.y.aay()))
+			{
+				LzuhVZ += b.y.agp();
+			}
+			try
+			{
+				if (gu != null)
+				{
+					foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 value in (CollectionBase)gr.__nec6e1c77fb34b500939e1aa0())
+					{
+						// An attribute counts as missing only if it is required, belongs to gu's
+						// set, has no default, is not already mapped in gs.bbn and its value on
+						// the item is empty. Each missing attribute sets hh, which makes mt reject
+						// the item.
+						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.d6vDpZ()) && value.rtMrnZ() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.d6vDpZ()))
+						{
+							hh = true;
+							if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(b.y.aay()))
+							{
+								LzuhVZ += b.y.aay();
+							}
+							LzuhVZ = LzuhVZ + b.y.adk() + value.ytPx1Z() + b.y.agq();
+							ubryP = (ubryP || LzuhVZ != string.Empty);
+						}
+					}
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zf(), b.y.agr(), new object[]
+				{
+					b.y.ags(),
+					ex.Message
+				});
+			}
+		}
+
+		/// <summary>
+		/// Returns true when the attribute value is null, empty, or cannot be read; a failed lookup
+		/// counts as empty so the column is reported as missing.
+		/// </summary>
+		private bool IsAttributeValueEmpty(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, string h)
+		{
+			bool result = true;
+			try
+			{
+				result = (e.TqrxlZ()[h] == null || string.IsNullOrEmpty(e.TqrxlZ()[h].ToString()));
+			}
+			catch (Exception ex)
+			{
+				result = true;
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.acn(), b.y.ago(), ex.Message);
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// Processes one item in a fixed order, because CheckRequiredAttributes must see the values
+		/// set by ApplyFolderMetadata. Returns false when the item should be skipped because a rule
+		/// failed, an error occurred, or a required value is missing.
+		/// </summary>
+		private bool mt(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		{
+			mr();
+			ng(e);
+			ms(e);
+			pXiaR();
+			ApplyFolderMetadata(e);
+			ko();
+			CheckRequiredAttributes(e);
+			MetadataRuleValidationResult metadataRuleValidationResult = MetadataRuleValidationResult.ErrorOccurred;
+			string text = "";
+			// Rules are evaluated only when enabled; otherwise the item always proceeds (hf =
+			// true).
+			if (fy || ZISES)
+			{
+				if (umLokZ)
+				{
+					metadataRuleValidationResult = kr(out text);
+					if (metadataRuleValidationResult == MetadataRuleValidationResult.Satisfied)
+					{
+						if (gn.UpdateRuleSettings.ImportIfRuleSatisfied || gn.DeleteRuleSettings.ImportIfRuleSatisfied)
+						{
+							hf = true;
+						}
+					}
+					else if (metadataRuleValidationResult == MetadataRuleValidationResult.NotSatisfied)
+					{
+						// In this mode a failed delete rule is judged by the delete settings; in
+						// every other case the update settings decide.
+						if (ZLQ3L == b.y.Ћ())
+						{
+							if (gz == ItemActionOptions.Delete)
+							{
+								if (!gn.DeleteRuleSettings.ImportIfRuleSatisfied)
+								{
+									hf = true;
+								}
+							}
+							else if (!gn.UpdateRuleSettings.ImportIfRuleSatisfied)
+							{
+								hf = true;
+							}
+						}
+						else if (!gn.UpdateRuleSettings.ImportIfRuleSatisfied)
+						{
+							hf = true;
+						}
+					}
+					else if (metadataRuleValidationResult == MetadataRuleValidationResult.ErrorOccurred)
+					{
+						hf = false;
+					}
+				}
+				else
+				{
+					umLokZ = false;
+				}
+			}
+			else
+			{
+				hf = true;
+			}
+			if (!hf)
+			{
+				if (metadataRuleValidationResult == MetadataRuleValidationResult.ErrorOccurred)
+				{
+					// -704 marks an error while evaluating the rule; 20 marks an item skipped
+					// because its rule was not met, and that case increments jw.
+					bWxRE = -704;
+					jl = b.y.agh();
+					if (umLokZ)
+					{
+						xmw2z = text;
+					}
+					else
+					{
+						xmw2z = gv;
+					}
+				}
+				else
+				{
+					bWxRE = 20;
+					jl = b.y.agi();
+					jw++;
+				}
+			}
+			// Each message is recorded with its flag (iq, itg8QZ, RHTEP, ir, C43qHZ, GC4gBZ)
+			// before the item's outcome is decided, so it is reported even when the item is
+			// skipped.
+			GbUgKZ(iq, hj);
+			GbUgKZ(itg8QZ, qsvqbZ);
+			GbUgKZ(RHTEP, hk);
+			GbUgKZ(ir, hl);
+			GbUgKZ(C43qHZ, rEG4R);
+			GbUgKZ(GC4gBZ, hm);
+			// With no matching row, the prefix chosen depends on whether the item is also being
+			// rejected.
+			if (ubryP && !hi && ooBIY != null)
+			{
+				if (!hf || hh || hg)
+				{
+					LzuhVZ = lf(b.y.agj(), LzuhVZ);
+				}
+				else
+				{
+					LzuhVZ = lf(b.y.agk(), LzuhVZ);
+				}
+			}
+			if (ubryP && LzuhVZ != string.Empty)
+			{
+				// gj is set only when row-related errors occur for an item that did match a row.
+				if (!gj && hi)
+				{
+					gj = true;
+				}
+				if (xmw2z != string.Empty && !xmw2z.EndsWith(b.y.aay()))
+				{
+					xmw2z += b.y.aay();
+				}
+				xmw2z = xmw2z + b.y.agl() + LzuhVZ;
+				ne(it, LzuhVZ);
+			}
+			if (!hf || yVWHu)
+			{
+				ZmeCY();
+				eaBt();
+				return false;
+			}
+			// A missing required value overrides any earlier status with -800, increments ju and
+			// clears XxJjXZ.
+			if (hh)
+			{
+				ju++;
+				bWxRE = -800;
+				jl = b.y.agm();
+				xmw2z = b.y.agn();
+				XxJjXZ = string.Empty;
+				ZmeCY();
+				eaBt();
+				return false;
+			}
+			return true;
+		}
+
+		private string mm(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 h, string @as, out string by)
+		{
+			string text = string.Empty;
+			string result = string.Empty;
+			by = string.Empty;
+			try
+			{
+				if (h.__nb0abfb095c5eae6afe17cf63() == b.y.afw())
+				{
+					result = uBzz8Z(e, h, @as, out by);
+				}
+				else if (h.__nb0abfb095c5eae6afe17cf63() == b.y.afx() || h.__nb0abfb095c5eae6afe17cf63() == b.y.afy())
+				{
+					result = ly(e, h, @as, out by);
+				}
+				else if (h.__nb0abfb095c5eae6afe17cf63() == b.y.afz())
+				{
+					result = lt(@as, out by);
+					if (!string.IsNullOrEmpty(result))
+					{
+						result += b.y.aga();
+					}
+					text = b.y.agb() + by;
+					e.__n1c6492379ec0332392778fe9(h.d6vDpZ(), text);
+				}
+				else
+				{
+					string arg = h.__nb0abfb095c5eae6afe17cf63();
+					if (arg != null)
+					{
+						// For the listed types the date kind is marked Local before conversion.
+						if (arg == b.y.agc() || arg == b.y.agd() || arg == b.y.age())
+						{
+							e.__na8e3d726f580eb7071e9ef5a(h.d6vDpZ(), DateTimeKind.Local);
+						}
+						else if (arg == b.y.agf())
+						{
+							e.N3MyoZ(h.d6vDpZ());
+						}
+					}
+					result = h.BAdatZ(@as, ref by, ref text, false);
+					e.__n0dbb4f2970696647f5a04bd4(h.d6vDpZ(), by);
+				}
+			}
+			catch (Exception ex)
+			{
+				result = ex.Message;
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ado(), b.y.agg(), ex.Message);
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// Sets the created date and then the modified date; the two blocks follow the same steps.
+		/// If the preliminary check nZG2jZ returns text, it is reported as a warning and the option
+		/// switch is skipped.
+		/// </summary>
+		private void ApplyFolderDateMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
+		{
+			if (gn.Metadata.ImportFolderCreatedDate)
+			{
+				string text = "";
+				string text2 = "";
+				hn = false;
+				hk = false;
+				RHTEP = "";
+				text2 = nZG2jZ(false, true);
+				if (string.IsNullOrEmpty(text2))
+				{
+					switch (gn.Metadata.FolderCreatedDateOptions)
+					{
+					case MetadataSystemDateUpdateOptions.CurrentDate:
+						qPBhn = DateTime.Now;
+						break;
+					case MetadataSystemDateUpdateOptions.SpecifyDateValue:
+						qPBhn = DateTime.MinValue;
+						try
+						{
+							qPBhn = DateTime.Parse(gn.Metadata.FolderCreatedDate, CultureInfo.CurrentCulture);
+						}
+						catch (Exception ex)
+						{
+							text2 = string.Concat(new string[]
+							{
+								b.y.afk(),
+								ex.Message,
+								b.y.afl(),
+								gn.Metadata.FolderCreatedDate,
+								b.y.afm()
+							});
+							qPBhn = DateTime.Now;
+						}
+						break;
+					case MetadataSystemDateUpdateOptions.MatchingColumn:
+						qPBhn = DateTime.MinValue;
+						if (it != null)
+						{
+							if (ooBIY.Columns.Contains(gn.Metadata.FolderCreatedDate))
+							{
+								text = it[gn.Metadata.FolderCreatedDate].ToString();
+							}
+							else
+							{
+								// A missing column still yields a parseable "now" value, so
+								// parsing succeeds and only the column error is reported.
+								text = DateTime.Now.ToString();
+								text2 = b.y.aek() + gn.Metadata.FolderCreatedDate + b.y.ael();
+							}
+							// Uses an exact parse when a date or time format is configured. For
+							// example, "dd/MM/yyyy" plus the separator plus "HH:mm" must match the
+							// cell text exactly, independent of the machine culture; with both
+							// formats blank, the current culture is used.
+							string str = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+							try
+							{
+								if (str.Trim() == "")
+								{
+									qPBhn = DateTime.Parse(text, CultureInfo.CurrentCulture);
+								}
+								else
+								{
+									qPBhn = DateTime.ParseExact(text, str.Trim(), CultureInfo.InvariantCulture);
+								}
+							}
+							catch (Exception ex2)
+							{
+								text2 = string.Concat(new string[]
+								{
+									b.y.adk(),
+									gn.Metadata.FolderCreatedDate,
+									b.y.afn(),
+									ex2.Message,
+									b.y.aam(),
+									StringFormat.Quotes(text)
+								});
+								qPBhn = DateTime.Now;
+							}
+						}
+						break;
+					// Rule-based options take the item's own date into hr; when hr is still
+					// MinValue the chosen qPBhn value is written instead.
+					case MetadataSystemDateUpdateOptions.RuleAuthorModifiedDate:
+					case MetadataSystemDateUpdateOptions.RuleAuthorCreatedDate:
+					{
+						string text4 = "";
+						try
+						{
+							hr = e.__n0fc594b1c5bd7c30c6eac959();
+						}
+						catch (Exception ex3)
+						{
+							text2 = string.Concat(new string[]
+							{
+								b.y.afk(),
+								ex3.Message,
+								b.y.afl(),
+								text4,
+								b.y.afm()
+							});
+							hr = DateTime.MinValue;
+						}
+						break;
+					}
+					default:
+						text2 = b.y.aeu() + gn.Metadata.FolderCreatedDateOptions.ToString() + b.y.afo();
+						break;
+					}
+					if (!string.IsNullOrEmpty(text2))
+					{
+						if (hd != null)
+						{
+							// The alternate created date is used only in this mode; a successful
+							// fallback is recorded through hn and is not raised as a warning.
+							if (ZLQ3L == b.y.aec())
+							{
+								if (!string.Equals(hd.MetadataSettings.AlternateFolderCreatedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
+								{
+									qPBhn = DateTime.MinValue;
+									try
+									{
+										qPBhn = DateTime.Parse(hd.MetadataSettings.AlternateFolderCreatedDate, CultureInfo.CurrentCulture);
+										text2 = string.Empty;
+									}
+									catch (Exception ex4)
+									{
+										qPBhn = DateTime.MinValue;
+										text2 = string.Concat(new string[]
+										{
+											b.y.afk(),
+											ex4.Message,
+											b.y.afl(),
+											hd.MetadataSettings.AlternateFolderCreatedDate,
+											b.y.afp()
+										});
+									}
+									if (string.IsNullOrEmpty(text2))
+									{
+										text2 = b.y.aeo() + hd.MetadataSettings.AlternateFolderCreatedDate + b.y.afq();
+										hn = true;
+									}
+								}
+								else
+								{
+									hn = true;
+									text2 = b.y.aeo() + DateTime.Now.ToShortDateString() + b.y.afq();
+								}
+							}
+						}
+					}
+					if (!string.IsNullOrEmpty(text2))
+					{
+						if (hn)
+						{
+							RHTEP = text2;
+						}
+						else
+						{
+							RHTEP = lf(b.y.afr(), text2);
+							hk = true;
+						}
+					}
+					// Attribute-kind toggling around the write means an explicit value is stored
+					// as Unspecified and a rule date as Utc; gr is always left in Utc.
+					if (e.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+					{
+						__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 attribute = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.acb());
+						if (hr.CompareTo(DateTime.MinValue) == 0)
+						{
+							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+							e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute, qPBhn.ToString(b.y.afs()));
+							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Unspecified);
+							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+						}
+						else
+						{
+							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+							e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute, hr.ToString(b.y.afs()));
+							e.__na8e3d726f580eb7071e9ef5a(b.y.acb(), DateTimeKind.Utc);
+						}
+					}
+				}
+				else
+				{
+					RHTEP = lf(b.y.afr(), text2);
+					hk = true;
+				}
+			}
+			if (gn.Metadata.ImportFolderModifiedDate)
+			{
+				string text5 = "";
+				string text6 = "";
+				hn = false;
+				hl = false;
+				GC4gBZ = "";
+				text6 = nZG2jZ(false, false);
+				if (string.IsNullOrEmpty(text6))
+				{
+					switch (gn.Metadata.FolderModifiedDateOptions)
+					{
+					case MetadataSystemDateUpdateOptions.CurrentDate:
+						hs = DateTime.Now;
+						break;
+					case MetadataSystemDateUpdateOptions.SpecifyDateValue:
+						hs = DateTime.MinValue;
+						try
+						{
+							hs = DateTime.Parse(gn.Metadata.FolderModifiedDate, CultureInfo.CurrentCulture);
+						}
+						catch (Exception ex5)
+						{
+							text6 = string.Concat(new string[]
+							{
+								b.y.afk(),
+								ex5.Message,
+								b.y.afl(),
+								gn.Metadata.FolderModifiedDate,
+								b.y.afm()
+							});
+							hs = DateTime.Now;
+						}
+						break;
+					case MetadataSystemDateUpdateOptions.MatchingColumn:
+						// Unlike created, an unmatched modified date defaults to now, but a parse
+						// failure yields MinValue.
+						hs = DateTime.Now;
+						if (it != null)
+						{
+							if (ooBIY.Columns.Contains(gn.Metadata.FolderModifiedDate))
+							{
+								text5 = it[gn.Metadata.FolderModifiedDate].ToString();
+							}
+							else
+							{
+								text5 = DateTime.Now.ToString();
+								text6 = b.y.aek() + gn.Metadata.FolderModifiedDate + b.y.ael();
+							}
+							string str = gn.Lookup.DateFormat + b.y.aam() + gn.Lookup.TimeFormat;
+							try
+							{
+								if (str.Trim() == "")
+								{
+									hs = DateTime.Parse(text5, CultureInfo.CurrentCulture);
+								}
+								else
+								{
+									hs = DateTime.ParseExact(text5, str.Trim(), CultureInfo.InvariantCulture);
+								}
+							}
+							catch (Exception ex6)
+							{
+								text6 = string.Concat(new string[]
+								{
+									b.y.adk(),
+									gn.Metadata.FolderModifiedDate,
+									b.y.afn(),
+									ex6.Message,
+									b.y.aam(),
+									StringFormat.Quotes(text5)
+								});
+								hs = DateTime.MinValue;
+							}
+						}
+						break;
+					case MetadataSystemDateUpdateOptions.RuleAuthorModifiedDate:
+					case MetadataSystemDateUpdateOptions.RuleAuthorCreatedDate:
+					{
+						string text8 = "";
+						try
+						{
+							ht = e.__nd0fc033fe0615cbd05cb88c8();
+						}
+						catch (Exception ex7)
+						{
+							text6 = string.Concat(new string[]
+							{
+								b.y.afk(),
+								ex7.Message,
+								b.y.afl(),
+								text8,
+								b.y.afm()
+							});
+							ht = DateTime.MinValue;
+						}
+						break;
+					}
+					default:
+						text6 = b.y.aeu() + gn.Metadata.FolderModifiedDateOptions.ToString() + b.y.aft();
+						break;
+					}
+					if (!string.IsNullOrEmpty(text6))
+					{
+						if (hd != null)
+						{
+							if (ZLQ3L == b.y.aec())
+							{
+								if (!string.Equals(hd.MetadataSettings.AlternateFolderModifiedDate, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
+								{
+									hs = DateTime.MinValue;
+									try
+									{
+										hs = DateTime.Parse(hd.MetadataSettings.AlternateFolderModifiedDate, CultureInfo.CurrentCulture);
+										text6 = string.Empty;
+									}
+									catch (Exception ex8)
+									{
+										hs = DateTime.MinValue;
+										text6 = string.Concat(new string[]
+										{
+											b.y.afk(),
+											ex8.Message,
+											b.y.afl(),
+											hd.MetadataSettings.AlternateFolderModifiedDate,
+											b.y.afp()
+										});
+									}
+									if (string.IsNullOrEmpty(text6))
+									{
+										text6 = b.y.aeo() + hd.MetadataSettings.AlternateFolderModifiedDate + b.y.afu();
+										hn = true;
+									}
+								}
+								else
+								{
+									hn = true;
+									text6 = b.y.aeo() + DateTime.Now.ToShortDateString() + b.y.afu();
+								}
+							}
+						}
+					}
+					if (!string.IsNullOrEmpty(text6))
+					{
+						if (hn)
+						{
+							ir = text6;
+						}
+						else
+						{
+							ir = lf(b.y.afv(), text6);
+							hl = true;
+						}
+					}
+					if (e.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+					{
+						__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 attribute2 = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.Р());
+						if (ht.CompareTo(DateTime.MinValue) == 0)
+						{
+							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Unspecified);
+							e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute2, hs.ToString(b.y.afs()));
+							e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Unspecified);
+							gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+							// Returning here ends the method after the modified date, which is the
+							// last step.
+							return;
+						}
+						gr.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+						e.__n0e1977c003de40bf4804af25().__n0dbb4f2970696647f5a04bd4(attribute2, ht.ToString(b.y.afs()));
+						e.__na8e3d726f580eb7071e9ef5a(b.y.Р(), DateTimeKind.Utc);
+						return;
+					}
+				}
+				else
+				{
+					hl = true;
+					ir = lf(b.y.afv(), text6);
+				}
+			}
+		}
+	}
+}

@@ -1,0 +1,1079 @@
+namespace nxZDiZ {
+    using System;
+    using System.Collections.Generic;
+    using System.Collections.Specialized;
+    using System.Data;
+    using System.Globalization;
+    
+    
+    public partial class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    {
+        
+        /// <summary>
+        /// Chooses the check-in comment into ev. FromMetadataColumn leaves ev unchanged when ooBIY
+        /// lacks the named column. Errors are only logged, so ev may keep the previous item's
+        /// comment.
+        /// </summary>
+        private void SetCheckInComment(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a document)
+        {
+            try
+            {
+                switch (this.fl.FileOptions.DefaultCheckInCommentOption)
+                {
+                    case Pelvera.DocKIT.Controls.CheckInCommentOptions.CommentsFromXml:
+                        this.ev = document.__n53024a1aa48d930a7d22293a();
+                        break;
+                    case Pelvera.DocKIT.Controls.CheckInCommentOptions.FixedValue:
+                        this.ev = this.fl.FileOptions.CheckInComments;
+                        break;
+                    case Pelvera.DocKIT.Controls.CheckInCommentOptions.FromMetadataColumn:
+                        if (this.ooBIY.Columns.Contains(this.fl.FileOptions.CheckInComments))
+                        {
+                            this.ev = this.fe[this.fl.FileOptions.CheckInComments].ToString();
+                        }
+                        break;
+                }
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.aje(), ex.Message);
+            }
+        }
+        
+        /// <summary>
+        /// The first source registered for a content type name is kept, and later calls with the
+        /// same name are ignored. The lookup is case-sensitive unless zDm7vZ was created with a
+        /// comparer.
+        /// </summary>
+        private void AddContentTypeSource(string contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource source)
+        {
+            if ((this.fp.zDm7vZ.ContainsKey(contentTypeName) == false))
+            {
+                this.fp.zDm7vZ.Add(contentTypeName, source);
+            }
+        }
+        
+        /// <summary>
+        /// Runs one item through update, delete and folder traversal. Status fields (gy, gz, bWxRE,
+        /// xmw2z, ha, hb) are reset at the start so nothing carries over from the previous item. hj
+        /// counts every call and hk counts only successful updates. Returns false to stop the
+        /// caller when a delete or folder option says this item ends the run.
+        /// </summary>
+        private bool ProcessItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string itemName, bool updateItem, double progressStep, bool isLibrary)
+        {
+            bool success = true;
+            string errorMessage;
+            string itemUrl = item.__na125081a0ea7a5c88b26f709();
+            __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file = null;
+            this.gy = u.aiy();
+            this.gz = item.__na125081a0ea7a5c88b26f709();
+            this.bWxRE = 0;
+            this.xmw2z = "";
+            this.ha = "";
+            this.hb = System.DateTime.Now;
+            this.eaBt();
+            this.hj++;
+            // The update block is skipped for delete actions and when the item's value from this
+            // method equals fq's. Deletion is handled further down instead.
+            if (((this.gc != nxZDiZ.j8osm.ItemActionOptions.Delete) 
+                        && (this.fq.__na125081a0ea7a5c88b26f709() != item.__na125081a0ea7a5c88b26f709())))
+            {
+                this.ls(item);
+                // jc decides whether this item takes part at all. Items it rejects get no status,
+                // no counters beyond hj and no ZmeCY call.
+                if (this.jc(item, itemName, isLibrary))
+                {
+                    // 1 means processed. The failure paths below overwrite it with -800, so a
+                    // later status always wins over this one.
+                    this.bWxRE = 1;
+                    errorMessage = string.Empty;
+                    // Both ea and ec must be false for a real update. When only ec is set, the
+                    // item is marked failed below without touching the server.
+                    if (((this.ea == false) 
+                                && (this.ec == false)))
+                    {
+                        try
+                        {
+                            if (updateItem)
+                            {
+                                if (isLibrary)
+                                {
+                                    file = item.__n0e1977c003de40bf4804af25();
+                                    // With VersionSuppressRequired, qu is called instead of D9k1V,
+                                    // so success stays true and the later steps still run. Without
+                                    // it but with UUlxKZ, D9k1V runs first and qu is called
+                                    // afterwards with true, even if D9k1V failed.
+                                    if (this.fl.FileOptions.VersionSuppressRequired == true)
+                                    {
+                                        this.fs.qu(file, this.fl.FileOptions.VersionSuppressRequired);
+                                    }
+                                    else
+                                    {
+                                        if (this.UUlxKZ == true)
+                                        {
+                                            success = file.D9k1V();
+                                            this.fs.qu(file, true);
+                                        }
+                                        else
+                                        {
+                                            success = file.D9k1V();
+                                        }
+                                    }
+                                    // When ix reports a change, the file is fetched again so that
+                                    // cOTqBZ works on the object obtained after ix rather than the
+                                    // one taken before it.
+                                    if (((success == true) 
+                                                && this.ix(item, this.B7msN)))
+                                    {
+                                        file = item.__n0e1977c003de40bf4804af25();
+                                    }
+                                    if (success == true)
+                                    {
+                                        success = this.cOTqBZ(file);
+                                    }
+                                }
+                                else
+                                {
+                                    // List items follow the same order of D9k1V then ix, but ix's
+                                    // result is ignored here. jt runs whether or not D9k1V
+                                    // succeeded.
+                                    success = item.D9k1V();
+                                    if (success == true)
+                                    {
+                                        this.ix(item, this.B7msN);
+                                    }
+                                    this.jt(item);
+                                }
+                            }
+                            else
+                            {
+                                // With updateItem false nothing is written, yet the item still
+                                // counts as a success in hk.
+                                success = true;
+                            }
+                        }
+                        catch (System.Exception ex)
+                        {
+                            success = false;
+                            errorMessage = ex.Message;
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aiz(), itemUrl, errorMessage);
+                        }
+                        finally
+                        {
+                            // The counters are settled in finally so they run on both the normal
+                            // and the exception path. An empty message is not appended to xmw2z,
+                            // so a plain false from D9k1V leaves xmw2z unchanged.
+                            if (success == true)
+                            {
+                                this.hk++;
+                                this.ha = u.aja();
+                            }
+                            else
+                            {
+                                this.bWxRE = -800;
+                                this.ha = u.ajb();
+                                if ((errorMessage != string.Empty))
+                                {
+                                    this.xmw2z = this.kp(errorMessage, this.xmw2z);
+                                }
+                            }
+                        }
+                    }
+                    else
+                    {
+                        // When ea is true the status is left untouched. When only ec is true the
+                        // item is marked failed.
+                        if ((this.ea == false))
+                        {
+                            this.bWxRE = -800;
+                            this.ha = u.ajb();
+                        }
+                    }
+                    if ((this.ubryP == true))
+                    {
+                        // lw runs at most once per run. It runs the first time eb is set, and ft
+                        // latches afterwards.
+                        if (((this.ft == false) 
+                                    && (this.eb == true)))
+                        {
+                            this.ft = true;
+                            this.lw();
+                        }
+                        this.lq(this.fe, this.LzuhVZ);
+                        this.xmw2z = this.kp(this.xmw2z, (u.adz() + this.LzuhVZ));
+                    }
+                    if ((this.ec == true))
+                    {
+                        // A separator is added only when xmw2z already has text and does not yet
+                        // end with one. This keeps a single separator before fd is appended.
+                        if (((this.xmw2z != string.Empty) 
+                                    && (this.xmw2z.EndsWith(u.acn()) == false)))
+                        {
+                            this.xmw2z = (this.xmw2z + u.aco());
+                        }
+                        this.xmw2z = (this.xmw2z + (u.aea() + this.fd));
+                    }
+                    // ZmeCY is called only for real updates, so the updateItem false case produces
+                    // no entry from this point.
+                    if ((updateItem == true))
+                    {
+                        this.ZmeCY();
+                    }
+                }
+            }
+            // This is the ua mode handling. When ga differs from to, a delete runs hu first. If hu
+            // returns false the item is removed with jk; if it returns true the item is marked
+            // with -800 and the ajc/ajd texts instead.
+            if ((this.ZLQ3L == u.ua()))
+            {
+                if ((this.ga != u.to()))
+                {
+                    if ((this.gc == nxZDiZ.j8osm.ItemActionOptions.Delete))
+                    {
+                        if ((this.hu(item, progressStep) == false))
+                        {
+                            this.jk(item);
+                        }
+                        else
+                        {
+                            this.bWxRE = -800;
+                            this.ha = u.ajc();
+                            this.xmw2z = u.ajd();
+                            this.ZmeCY();
+                        }
+                    }
+                    // With ReferenceOption set, processing stops after the first item in this
+                    // mode. Traversal, disposal and the progress step below are not reached.
+                    if ((this.fl.Metadata.ReferenceOption == true))
+                    {
+                        return false;
+                    }
+                }
+                else
+                {
+                    // When ga equals to, a delete is done directly here, except for VfFML and when
+                    // folder traversal for delete is on. The result of jk is returned, so child
+                    // handling is skipped.
+                    if (((item.Equals(this.VfFML) == false) 
+                                    && (this.fl.FolderOptions.TraverseFolderForDeleteAction == 0)))
+                    {
+                        if (this.jc(item, item.__na125081a0ea7a5c88b26f709(), isLibrary))
+                        {
+                            return this.jk(item);
+                        }
+                    }
+                }
+            }
+            // ht is called unless xmaZdZ's value is exactly 1, in which case hs is called. Both
+            // get the same progress step.
+            if ((item.xmaZdZ().__n44743630dc4ac83e8f128480() != 1))
+            {
+                this.ht(item, progressStep);
+            }
+            else
+            {
+                this.hs(item, progressStep);
+            }
+            // With ProcessTopLevelOnly set, the descent into hv is stopped in ua mode only when
+            // traversal for delete is on. In other modes it is stopped only when
+            // ProcessRootFolderOnly is also set. Otherwise nZeH5 is cleared before descending.
+            if ((this.fl.FolderOptions.ProcessTopLevelOnly == true))
+            {
+                if ((this.ZLQ3L == u.ua()))
+                {
+                    if ((this.fl.FolderOptions.TraverseFolderForDeleteAction != 0))
+                    {
+                        return false;
+                    }
+                }
+                else
+                {
+                    if ((this.fl.FolderOptions.ProcessRootFolderOnly == true))
+                    {
+                        return false;
+                    }
+                    this.nZeH5 = false;
+                }
+            }
+            this.hv(item, progressStep, isLibrary);
+            // With ProcessWithFolderStructure set, the folder itself is deleted after hv has
+            // handled its contents. VfFML is never deleted here and jc must accept the item. The
+            // same hu test and -800 marking are used as above.
+            if (((this.fl.FolderOptions.ProcessWithFolderStructure == true) 
+                        && ((this.gc == nxZDiZ.j8osm.ItemActionOptions.Delete) 
+                        && ((item.Equals(this.VfFML) == false) 
+                        && this.jc(item, item.__na125081a0ea7a5c88b26f709(), isLibrary)))))
+            {
+                if ((this.hu(item, progressStep) == false))
+                {
+                    this.jk(item);
+                }
+                else
+                {
+                    this.bWxRE = -800;
+                    this.ha = u.ajc();
+                    this.xmw2z = u.ajd();
+                    this.ZmeCY();
+                }
+            }
+            // The item is disposed here. Callers must not use it after this method returns true.
+            if ((item != null))
+            {
+                item.Dispose();
+                item = null;
+            }
+            // awv accumulates the progress steps. For example, four items with a step of 2.5 add
+            // 10.
+            this.awv = (this.awv + progressStep);
+            this.eaBt();
+            return success;
+        }
+        
+        /// <summary>
+        /// Decides whether the reference column is left out of a write. CreateNew always writes it,
+        /// UpdateOrCreate asks the item, and every other action skips it. Null fields, other
+        /// columns and exceptions all give false, so the column is then written.
+        /// </summary>
+        private bool IsReferenceColumnSkipped(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)
+        {
+            try
+            {
+                if ((field != null))
+                {
+                    // The name comparison ignores case and uses the invariant culture, so "Ref"
+                    // and "REF" match.
+                    if ((string.Compare(this.fl.Metadata.ReferenceColumn, field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                    {
+                        switch (this.gc)
+                        {
+                            case nxZDiZ.j8osm.ItemActionOptions.CreateNew:
+                                return false;
+                            case nxZDiZ.j8osm.ItemActionOptions.UpdateOrCreate:
+                                return item.__ncaf97de34d89f8a7e0b0c006();
+                            default:
+                                return true;
+                        }
+                    }
+                }
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.aix(), ex.Message);
+            }
+            return false;
+        }
+        
+        /// <summary>
+        /// Fills the item's fields from one source row and returns the collected messages, or an
+        /// empty string. changed is set by yIXDe when any field is written.
+        /// </summary>
+        private string UpdateMetadataFromRow(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, System.Data.DataRow row, out bool changed)
+        {
+            System.Text.StringBuilder messages = new System.Text.StringBuilder();
+            changed = false;
+            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            Pelvera.DocKIT.Controls.MappingColumns mapping = null;
+            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            string value;
+            string fieldValue;
+            string error;
+            System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingUsers> usersList;
+            string mappedUser;
+            System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList;
+            string mappedDomain;
+            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca accountParser;
+            string domainName;
+            string userName;
+            string[] sourceDomains;
+            try
+            {
+                // fq is switched to Unspecified date handling while values are converted, and
+                // finally restores Utc. This also happens after an exception or an early return.
+                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                // Every column is tried on its own. An exception in one column is logged and the
+                // loop moves on to the next column.
+                foreach (System.Data.DataColumn column in this.fp.awc)
+                {
+                    try
+                    {
+                        field = null;
+                        field = this.fp.lzLcFZ[column];
+                        // Columns are skipped when they have no field, match either of the two
+                        // excluded internal names, or have one of the excluded field types. They
+                        // are also skipped when their field was already handled or
+                        // IsReferenceColumnSkipped says so. In ua mode, a column not listed in fm
+                        // is skipped as well.
+                        if ((field == null) 
+                                    || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (processedFields.Contains(field) == true) 
+                                    || (this.IsReferenceColumnSkipped(item, field) == true) 
+                                    || ((this.ZLQ3L == u.ua()) 
+                                    && (this.fm.Contains(column) == false)))
+                        {
+                            continue;
+                        }
+                        // Several columns can point at the same field. Only the first one in awc
+                        // writes it, and the later ones hit the processedFields check.
+                        processedFields.Add(field);
+                        value = string.Empty;
+                        if ((this.ZLQ3L == u.ua()))
+                        {
+                            if (((this.ooBIY.Columns.Contains(column.ColumnName) == true) 
+                                        && (this.fl.Lookup.MappingOption == 0)))
+                            {
+                                // The row's column names use '#' where field names have '.'. For
+                                // example, field "Doc.Type" is read from row column "Doc#Type".
+                                value = row[field.ytPx1Z().Replace('.', '#')].ToString();
+                            }
+                            else
+                            {
+                                // In ua mode with mapping on, the first mapping of type abp whose
+                                // destination matches the column is used. The source value is read
+                                // only when ooBIY has the column; otherwise the value stays empty.
+                                foreach (Pelvera.DocKIT.Controls.MappingColumns columnMapping in this.dv.ColumnMapping.Columns)
+                                {
+                                    if ((string.Equals(columnMapping.type, u.abp(), System.StringComparison.InvariantCultureIgnoreCase) 
+                                                && (string.Equals(columnMapping.Destination, column.ColumnName, System.StringComparison.InvariantCultureIgnoreCase) == true)))
+                                    {
+                                        mapping = columnMapping;
+                                        if ((this.ooBIY.Columns.Contains(column.ColumnName) == true))
+                                        {
+                                            value = row[columnMapping.Source].ToString().Trim();
+                                            break;
+                                        }
+                                        value = "";
+                                        break;
+                                    }
+                                }
+                                // An empty mapped value falls back to the row column of the same
+                                // trimmed name, if ooBIY has it.
+                                if (((string.IsNullOrEmpty(value) == true) 
+                                            && (this.ooBIY.Columns.Contains(column.ColumnName) == true)))
+                                {
+                                    value = row[column.ColumnName.Trim()].ToString();
+                                }
+                            }
+                        }
+                        else
+                        {
+                            value = row[field.ytPx1Z().Replace('.', '#')].ToString();
+                        }
+                        fieldValue = string.Empty;
+                        error = string.Empty;
+                        error = this.jn(item, field, value, out fieldValue);
+                        // When conversion fails and the mapping matches this column, the mapping's
+                        // default is tried instead. A default equal to aiv means the field is
+                        // skipped outright, with no message and no yIXDe call.
+                        if (((string.IsNullOrEmpty(error) == false) 
+                                    && (mapping != null)))
+                        {
+                            if ((string.Equals(mapping.Destination, column.ColumnName, System.StringComparison.InvariantCultureIgnoreCase) == true))
+                            {
+                                if ((string.Equals(mapping.DefaultValue, u.aiv(), System.StringComparison.InvariantCultureIgnoreCase) == true))
+                                {
+                                    continue;
+                                }
+                                value = mapping.DefaultValue.Trim();
+                            }
+                            error = this.jn(item, field, value, out fieldValue);
+                        }
+                        if ((string.IsNullOrEmpty(error) == false))
+                        {
+                            // After a failed conversion the user template is loaded again for each
+                            // field. The raw value is looked up case-insensitively. With no match,
+                            // an empty string is retried, which clears the error only if jn
+                            // accepts empty.
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
+                            if ((this.dx != null))
+                            {
+                                usersList = this.dx.PermissionsMapping.UsersList;
+                                mappedUser = string.Empty;
+                                foreach (Pelvera.DocKIT.Controls.MappingUsers userMapping in usersList)
+                                {
+                                    if ((string.Equals(userMapping.Source, value, System.StringComparison.InvariantCultureIgnoreCase) == true))
+                                    {
+                                        mappedUser = userMapping.Destination;
+                                        break;
+                                    }
+                                }
+                                error = this.jn(item, field, mappedUser, out fieldValue);
+                            }
+                        }
+                        if ((string.IsNullOrEmpty(error) == false))
+                        {
+                            // The domain template is tried last, only when the user mapping did
+                            // not clear the error.
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            if ((this.dx != null))
+                            {
+                                domainsList = this.dx.PermissionsMapping.DomainsList;
+                                mappedDomain = string.Empty;
+                                accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                domainName = accountParser.quDruZ(value);
+                                userName = accountParser.umsqI(value);
+                                foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
+                                {
+                                    // A domain mapping's source may list several domains separated
+                                    // by commas, each trimmed. For example, "Sales, HR" matches
+                                    // the domain "hr". The first mapping with a hit wins.
+                                    sourceDomains = domainMapping.Source.Split(new char[] {
+                                                ','});
+                                    foreach (string sourceDomain in sourceDomains)
+                                    {
+                                        if ((string.Equals(sourceDomain.Trim(), domainName.Trim(), System.StringComparison.InvariantCultureIgnoreCase) == true))
+                                        {
+                                            // When the destination contains xg, the user name goes
+                                            // first and the destination is appended. Otherwise the
+                                            // destination goes first, followed by the va separator
+                                            // and the user name.
+                                            if ((domainMapping.Destination.Contains(u.xg()) == true))
+                                            {
+                                                mappedDomain = (userName + (u.axt() + domainMapping.Destination));
+                                            }
+                                            else
+                                            {
+                                                mappedDomain = (domainMapping.Destination + (u.va() + userName));
+                                            }
+                                            break;
+                                        }
+                                    }
+                                }
+                                error = this.jn(item, field, mappedDomain, out fieldValue);
+                            }
+                        }
+                        // yIXDe gets the value that was last tried and the last error, so a mapped
+                        // user or domain is reported in place of the raw value.
+                        this.yIXDe(field, value, fieldValue, error, messages, ref changed);
+                    }
+                    catch (System.Exception ex)
+                    {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                    }
+                }
+                // An empty builder gives string.Empty, which callers can test to see that there
+                // were no messages.
+                if ((messages.Length == 0))
+                {
+                    return string.Empty;
+                }
+                return messages.ToString();
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aiw(), ex.Message);
+            }
+            finally
+            {
+                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+            }
+            return string.Empty;
+        }
+        
+        /// <summary>
+        /// The value written is the mapping's source text itself, not a value read from the row.
+        /// Outside ua mode every eligible column is handled. In ua mode only columns listed in fn
+        /// are handled.
+        /// </summary>
+        private string UpdateMetadataFromMapping(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, System.Data.DataRow row, out bool changed)
+        {
+            System.Text.StringBuilder messages = new System.Text.StringBuilder();
+            changed = false;
+            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            string value;
+            string sourceValue;
+            string fieldValue;
+            string error;
+            try
+            {
+                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                foreach (System.Data.DataColumn column in this.fp.awc)
+                {
+                    try
+                    {
+                        field = null;
+                        field = this.fp.lzLcFZ[column];
+                        if ((field == null) 
+                                    || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (processedFields.Contains(field) == true) 
+                                    || (this.IsReferenceColumnSkipped(item, field) == true) 
+                                    || ((this.ZLQ3L == u.ua()) 
+                                    && (this.fn.Contains(column.ColumnName) == false)))
+                        {
+                            continue;
+                        }
+                        processedFields.Add(field);
+                        value = string.Empty;
+                        sourceValue = string.Empty;
+                        // There is no break, so when several mappings share a destination the last
+                        // one wins. With no match the field is converted from an empty string.
+                        foreach (Pelvera.DocKIT.Controls.MappingColumns columnMapping in this.dv.ColumnMapping.Columns)
+                        {
+                            if ((string.Equals(columnMapping.Destination, column.ColumnName, System.StringComparison.InvariantCultureIgnoreCase) == true))
+                            {
+                                sourceValue = columnMapping.Source.Trim();
+                                value = sourceValue;
+                            }
+                        }
+                        fieldValue = string.Empty;
+                        error = string.Empty;
+                        error = this.jn(item, field, value, out fieldValue);
+                        this.yIXDe(field, value, fieldValue, error, messages, ref changed);
+                    }
+                    catch (System.Exception ex)
+                    {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                    }
+                }
+                if ((messages.Length == 0))
+                {
+                    return string.Empty;
+                }
+                return messages.ToString();
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aiw(), ex.Message);
+            }
+            finally
+            {
+                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+            }
+            return string.Empty;
+        }
+        
+        /// <summary>
+        /// Fills fields from lookups. Only columns listed in HCi25 are handled, and values come
+        /// from ku instead of the raw row cell.
+        /// </summary>
+        private string UpdateMetadataFromLookup(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, System.Data.DataRow row, out bool changed)
+        {
+            System.Text.StringBuilder messages = new System.Text.StringBuilder();
+            changed = false;
+            System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339> processedFields = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+            Pelvera.DocKIT.Controls.MappingColumns mapping = null;
+            __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field;
+            string value;
+            string fieldValue;
+            string error;
+            System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingUsers> usersList;
+            string mappedUser;
+            System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList;
+            string mappedDomain;
+            __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca accountParser;
+            string domainName;
+            string userName;
+            try
+            {
+                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Unspecified);
+                foreach (System.Data.DataColumn column in this.fp.awc)
+                {
+                    try
+                    {
+                        field = null;
+                        field = this.fp.lzLcFZ[column];
+                        if ((field == null) 
+                                    || (string.Compare(u.vp(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.vo(), field.ytPx1Z(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ahd(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.Ϊ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.έ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ΰ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.xn(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.τ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.ais(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.agg(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (string.Compare(u.μ(), field.d6vDpZ(), true, System.Globalization.CultureInfo.InvariantCulture) == 0) 
+                                    || (processedFields.Contains(field) == true) 
+                                    || (this.IsReferenceColumnSkipped(item, field) == true) 
+                                    || (this.HCi25.Contains(column.ColumnName) == false))
+                        {
+                            continue;
+                        }
+                        processedFields.Add(field);
+                        value = string.Empty;
+                        // Only the first mapping for the column is used. A lookup error from ku is
+                        // added to messages together with the destination name, and the field is
+                        // still converted.
+                        foreach (Pelvera.DocKIT.Controls.MappingColumns columnMapping in this.dv.ColumnMapping.Columns)
+                        {
+                            if ((string.Equals(columnMapping.Destination, column.ColumnName, System.StringComparison.InvariantCultureIgnoreCase) == true))
+                            {
+                                // mapping keeps the last matching entry across columns. A later
+                                // column without its own mapping still sees the previous column's
+                                // entry, but the destination check below then fails, so only a
+                                // plain retry with the same value happens.
+                                mapping = columnMapping;
+                                row[columnMapping.Source].ToString().Trim();
+                                value = this.ku(column.ColumnName, row, false, out this.TEThVZ);
+                                if ((string.IsNullOrEmpty(this.TEThVZ) == false))
+                                {
+                                    messages.Append((u.ait() + (columnMapping.Destination + (u.aiu() + this.TEThVZ))));
+                                }
+                                break;
+                            }
+                        }
+                        fieldValue = string.Empty;
+                        error = string.Empty;
+                        error = this.jn(item, field, value, out fieldValue);
+                        if (((string.IsNullOrEmpty(error) == false) 
+                                    && (mapping != null)))
+                        {
+                            if ((string.Equals(mapping.Destination, column.ColumnName, System.StringComparison.InvariantCultureIgnoreCase) == true))
+                            {
+                                if ((string.Equals(mapping.DefaultValue, u.aiv(), System.StringComparison.InvariantCultureIgnoreCase) == true))
+                                {
+                                    continue;
+                                }
+                                value = mapping.DefaultValue.Trim();
+                            }
+                            error = this.jn(item, field, value, out fieldValue);
+                        }
+                        // User mapping here uses whatever template dx currently holds and does not
+                        // reload it. When dx is null this step is skipped.
+                        if (((string.IsNullOrEmpty(error) == false) 
+                                    && (this.dx != null)))
+                        {
+                            usersList = this.dx.PermissionsMapping.UsersList;
+                            mappedUser = string.Empty;
+                            foreach (Pelvera.DocKIT.Controls.MappingUsers userMapping in usersList)
+                            {
+                                if ((string.Equals(userMapping.Source, value, System.StringComparison.InvariantCultureIgnoreCase) == true))
+                                {
+                                    mappedUser = userMapping.Destination;
+                                    break;
+                                }
+                            }
+                            error = this.jn(item, field, mappedUser, out fieldValue);
+                        }
+                        if ((string.IsNullOrEmpty(error) == false))
+                        {
+                            // dx is replaced with the domain template here, so the next column's
+                            // user step works with the domain template's settings.
+                            this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.DomainTemplateName, false, true);
+                            if ((this.dx != null))
+                            {
+                                domainsList = this.dx.PermissionsMapping.DomainsList;
+                                mappedDomain = string.Empty;
+                                accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
+                                domainName = accountParser.quDruZ(value);
+                                userName = accountParser.umsqI(value);
+                                foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
+                                {
+                                    // Domain sources here must match the whole domain name,
+                                    // case-insensitively. They are neither split on commas nor
+                                    // trimmed.
+                                    if ((string.Equals(domainMapping.Source, domainName, System.StringComparison.InvariantCultureIgnoreCase) == true))
+                                    {
+                                        if ((domainMapping.Destination.Contains(u.xg()) == true))
+                                        {
+                                            mappedDomain = (userName + (u.axt() + domainMapping.Destination));
+                                        }
+                                        else
+                                        {
+                                            mappedDomain = (domainMapping.Destination + (u.с() + userName));
+                                        }
+                                        break;
+                                    }
+                                }
+                                error = this.jn(item, field, mappedDomain, out fieldValue);
+                            }
+                        }
+                        this.yIXDe(field, value, fieldValue, error, messages, ref changed);
+                    }
+                    catch (System.Exception ex)
+                    {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aiw(), ex.Message);
+                    }
+                }
+                if ((messages.Length == 0))
+                {
+                    return string.Empty;
+                }
+                return messages.ToString();
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aiw(), ex.Message);
+            }
+            finally
+            {
+                this.fq.__na27997619b15ac1ef7a2eb7a(System.DateTimeKind.Utc);
+            }
+            return string.Empty;
+        }
+        
+        /// <summary>
+        /// Outside º mode every column counts as metadata. In º mode the trimmed column name must
+        /// match a configured folder column or file column, depending on isFolder. The match is
+        /// case-sensitive.
+        /// </summary>
+        private bool IsMetadataColumn(bool isFolder, System.Data.DataColumn column)
+        {
+            if ((this.ZLQ3L == u.º()))
+            {
+                if ((isFolder == true))
+                {
+                    foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this.fl.FolderMetadataColumns)
+                    {
+                        if ((column.ColumnName.Trim() == folderColumn.ColumnName.Trim()))
+                        {
+                            return true;
+                        }
+                    }
+                    return false;
+                }
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this.fl.FileMetadataColumns)
+                {
+                    if ((column.ColumnName.Trim() == fileColumn.ColumnName.Trim()))
+                    {
+                        return true;
+                    }
+                }
+                return false;
+            }
+            return true;
+        }
+        
+        /// <summary>
+        /// Same rule as IsMetadataColumn with isFolder true.
+        /// </summary>
+        private bool IsFolderMetadataColumn(System.Data.DataColumn column)
+        {
+            if ((this.ZLQ3L == u.º()))
+            {
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata folderColumn in this.fl.FolderMetadataColumns)
+                {
+                    if ((column.ColumnName.Trim() == folderColumn.ColumnName.Trim()))
+                    {
+                        return true;
+                    }
+                }
+                return false;
+            }
+            return true;
+        }
+        
+        /// <summary>
+        /// Same rule as IsMetadataColumn with isFolder false.
+        /// </summary>
+        private bool IsFileMetadataColumn(System.Data.DataColumn column)
+        {
+            if ((this.ZLQ3L == u.º()))
+            {
+                foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata fileColumn in this.fl.FileMetadataColumns)
+                {
+                    if ((column.ColumnName.Trim() == fileColumn.ColumnName.Trim()))
+                    {
+                        return true;
+                    }
+                }
+                return false;
+            }
+            return true;
+        }
+        
+        /// <summary>
+        /// Both sides are trimmed and compared without case, so " Title" matches "title ". An empty
+        /// collection gives false. A null value throws at Trim.
+        /// </summary>
+        private bool ContainsValue(System.Collections.Specialized.StringCollection values, string value)
+        {
+            bool found = false;
+            value = value.Trim();
+            foreach (string entry in values)
+            {
+                if ((string.Compare(entry.Trim(), value, true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                {
+                    found = true;
+                    break;
+                }
+            }
+            return found;
+        }
+        
+        /// <summary>
+        /// Sets the content type on a document by name, matched case-insensitively after trimming.
+        /// Returns an empty string on success or when the name is null, and a formatted message
+        /// otherwise. Exceptions are logged and also return an empty string.
+        /// </summary>
+        private string SetContentType(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a document, string contentTypeName)
+        {
+            string message = "";
+            string fieldName = "";
+            string fieldValue = "";
+            try
+            {
+                // fw is cleared first so that a match from an earlier call cannot hide a name that
+                // is not found now.
+                this.fw = null;
+                if ((contentTypeName != null))
+                {
+                    foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                    {
+                        if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                        {
+                            this.fw = contentType;
+                            // Only types whose xRXJGZ does not start with aij are applied. A
+                            // matching name with that prefix gives the aiq message instead.
+                            if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
+                            {
+                                this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                document.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
+                                this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                document.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                break;
+                            }
+                            message = string.Format(u.aiq(), contentTypeName);
+                            break;
+                        }
+                    }
+                    // fw stays null only when no name matched, which gives the not-found message.
+                    if ((this.fw == null))
+                    {
+                        message = string.Format(u.ail(), contentTypeName);
+                    }
+                }
+                return message;
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.air(), ex.Message);
+                return "";
+            }
+        }
+        
+        /// <summary>
+        /// For folders, only content types whose xRXJGZ starts with aij are applied. For files,
+        /// only those that do not start with it. A name match of the other kind gives ain or aio.
+        /// </summary>
+        private string SetContentType(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file, string contentTypeName, bool isFolder)
+        {
+            string message = "";
+            string fieldName = "";
+            string fieldValue = "";
+            try
+            {
+                this.fw = null;
+                if ((contentTypeName != null))
+                {
+                    if ((isFolder == true))
+                    {
+                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                        {
+                            if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                            {
+                                this.fw = contentType;
+                                if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
+                                {
+                                    this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldName);
+                                    this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldName);
+                                    break;
+                                }
+                                message = string.Format(u.ain(), contentTypeName);
+                                break;
+                            }
+                        }
+                    }
+                    else
+                    {
+                        foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                        {
+                            if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                            {
+                                this.fw = contentType;
+                                if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
+                                {
+                                    this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldName);
+                                    this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldName);
+                                    break;
+                                }
+                                message = string.Format(u.aio(), contentTypeName);
+                                break;
+                            }
+                        }
+                    }
+                    if ((this.fw == null))
+                    {
+                        message = string.Format(u.aip(), contentTypeName);
+                    }
+                }
+                return message;
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.axv(), ex.Message);
+                return "";
+            }
+        }
+        
+        /// <summary>
+        /// For list items, only content types whose xRXJGZ starts with aij are applied. Other
+        /// matches give aik, and an unknown name gives ail.
+        /// </summary>
+        private string SetContentType(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item, string contentTypeName)
+        {
+            string message = "";
+            string fieldName = "";
+            string fieldValue = "";
+            try
+            {
+                this.fw = null;
+                if ((contentTypeName != null))
+                {
+                    foreach (__n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType in this.fq.__nbdad10256f4eaa36bf307de3())
+                    {
+                        if ((string.Compare(contentType.__ne4a280d20f0fb19bff4121a7, contentTypeName.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0))
+                        {
+                            this.fw = contentType;
+                            if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
+                            {
+                                this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                item.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
+                                this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                item.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
+                                break;
+                            }
+                            message = string.Format(u.aik(), contentTypeName);
+                            break;
+                        }
+                    }
+                    if ((this.fw == null))
+                    {
+                        message = string.Format(u.ail(), contentTypeName);
+                    }
+                }
+                return message;
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aim(), ex.Message);
+                return "";
+            }
+        }
+    }
+}

@@ -1,0 +1,1164 @@
+using System;
+using System.Collections.Generic;
+using System.Text;
+using __nd696e69bc17857f94b8e2375;
+using System.Runtime.InteropServices;
+using Microsoft.SharePoint.Client;
+using Pelvera.SharePoint.Remoting;
+using Pelvera.Windows.Application.Usage;
+using Pelvera.Windows.Application.Text;
+using Pelvera.DocKIT;
+using Pelvera.DocKIT.Controls;
+using Pelvera.DocKIT.Common;
+using Pelvera.DocKIT.AllList.Updating.DocKITListManagement12;
+using System.Linq.Expressions;
+using Pelvera.DocKIT.AllList.Updating.Schema;
+using System.Data;
+using Pelvera.Windows.Application.Logging;
+using System.IO;
+using System.Linq;
+
+
+namespace nxZDiZ
+{
+	/// <summary>
+    /// j8osm class
+    /// </summary>
+    public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+    {
+		/// <summary>
+        /// This method is used to update the meta data for the given folder item, either through the event override or directly.
+        /// 
+        /// In case of a Folder update, the import settings will be used to reset the create/modified date/By and content approval status.
+        /// </summary>
+        /// <param name="exportSource">The export file/folder properties</param>
+        /// <returns>A boolean value indicating whether to proceed with the update or not.</returns>
+        private bool UpdateExportedFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a exportSource)
+        {
+            // The return value is always true on every path here; callers treat it as "proceed
+            // with the default update".
+            bool _bDoDefaultOperation = true;
+            // When gt is present with bbs set, the update is handed to gt as one
+            // SPMetadataUpdateDetails request; otherwise the folder item is edited directly
+            // through the client object model.
+            if (gt != null && gt.bbs)
+            {
+                SPMetadataUpdateDetails spUpdateDetails = new SPMetadataUpdateDetails();
+                // Starts with no update flags; each section below ORs in its own flag, so the
+                // request is sent only if at least one section applied.
+                spUpdateDetails.UpdateType = SPMetadataUpdateType.UpdateNone;
+                spUpdateDetails.IsFolder = true;
+                spUpdateDetails.AllowUnsafeUpdates = this.gn.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
+
+                if (this.gr.__ne8c9393ff2519c6b3e0ef511() && this.gn.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)
+                {
+                    spUpdateDetails.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
+                    spUpdateDetails.ApprovalStatusType = this.iu;
+                    spUpdateDetails.Comment = this.iv;
+                }
+                if (this.gn.Metadata.ImportFolderCreatedDate || this.gn.Metadata.ImportFolderModifiedDate)
+                {
+                    spUpdateDetails.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
+                    if (this.gn.Metadata.ImportFolderCreatedDate)
+                    {
+                        spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateCreated;
+                        // DateTime.MinValue in hr means no UTC created date was captured, so the
+                        // local value in qPBhn is sent and tagged Local instead.
+                        if (hr.CompareTo(DateTime.MinValue) == 0)
+                        {
+                            spUpdateDetails.CreatedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Local;
+                            spUpdateDetails.Created = qPBhn;
+                        }
+                        else
+                        {
+                            spUpdateDetails.CreatedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Utc;
+                            spUpdateDetails.Created = hr;
+                        }
+                    }
+                    if (this.gn.Metadata.ImportFolderModifiedDate)
+                    {
+                        spUpdateDetails.SystemDateUpdateType |= SPSystemDateUpdateType.UpdateLastModified;
+                        // Same fallback as the created date: ht at DateTime.MinValue selects the
+                        // local hs value and the Local kind.
+                        if (ht.CompareTo(DateTime.MinValue) == 0)
+                        {
+                            spUpdateDetails.ModifiedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Local;
+                            spUpdateDetails.Modified = hs;
+                        }
+                        else
+                        {
+                            spUpdateDetails.ModifiedKind = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.DateTimeKind.Utc;
+                            spUpdateDetails.Modified = ht;
+                        }
+                    }
+                }
+                // "@@" in ii and ij marks an unset user; the system-user flag is added only if at
+                // least one of them holds a real value.
+                if (this.ii != "@@" || this.ij != "@@")
+                {
+
+                    spUpdateDetails.UpdateType |= SPMetadataUpdateType.UpdateSystemUsers;
+                    // When neither the created-by nor the modified-by option is set, the final
+                    // else still selects UpdateLastModifiedBy, so a user value alone is enough to
+                    // change the editor.
+                    if (gn.Metadata.ImportFolderCreatedBy && gn.Metadata.ImportFolderModifiedBy)
+                    {
+                        spUpdateDetails.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
+                    }
+                    else if (gn.Metadata.ImportFolderCreatedBy)
+                    {
+                        spUpdateDetails.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
+                    }
+                    else
+                    {
+                        spUpdateDetails.SystemUserUpdateType = SPSystemUserUpdateType.UpdateLastModifiedBy;
+                    }
+                    // Both user values are copied even when only one update type is selected; the
+                    // update type decides which one is applied.
+                    spUpdateDetails.CreatedBy = this.ii;
+                    spUpdateDetails.ModifiedBy = this.ij;
+                }
+                // Skips the call when nothing was selected, so a folder with no enabled options
+                // costs no request.
+                if (spUpdateDetails.UpdateType != SPMetadataUpdateType.UpdateNone) 
+                {
+                    this.gt.qRNq2Z(exportSource.__na125081a0ea7a5c88b26f709(), spUpdateDetails);
+                }
+            }
+            else
+            {
+                // The direct path runs only when this check on the source's KsvQaZ() object
+                // returns true.
+                if (exportSource.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
+                {
+                    this.UpdateFolderItemMetadata(exportSource);
+                }
+            }
+            
+            return _bDoDefaultOperation;
+        }
+
+        /// <summary>
+        /// This method is used to retrieve the ImportFile state of the ExportedValues text file 
+        /// </summary>
+        /// <param name="bExportSuccessful">bExportSuccessful</param>
+        /// <param name="bNative">bNative</param>
+        /// <returns></returns>
+        private string GetImportFileDateState(bool bExportSuccessful, bool bNative)
+        {
+            // Returns "FILE|1" or "META|1" for a successful export, "FILE|0" or "META|0" for the
+            // folder case, or an empty string when no date import applies or gt has bbs or bbt
+            // set.
+            string _sResult = string.Empty;
+            bool _bExportSuccessful = false;
+            bool _bNative = false;
+            try
+            {
+                _bExportSuccessful = bExportSuccessful;
+                _bNative = bNative;
+                if (this.gn.Metadata != null)
+                {
+                    if (_bExportSuccessful)
+                    {
+
+                        // File dates are only reported when the options ask for them and gt will
+                        // not do the update itself (gt null, or neither bbs nor bbt set).
+                        if ((this.gn.Metadata.ImportFileCreatedDate || this.gn.Metadata.ImportFileModifiedDate) &&
+                            (gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                        {
+                            
+                            if (_bNative)
+                            {
+                                _sResult = "FILE";
+                            }
+                            else
+                            {
+                                _sResult = "META";
+                            }
+                            // The trailing "|1" marks the successful-export case; the folder
+                            // branch below appends "|0".
+                            _sResult += "|1";
+                            
+                        }
+                    }
+                    else
+                    {
+                        if (this.gn.Metadata.ImportFolderCreatedDate || this.gn.Metadata.ImportFolderModifiedDate)
+                        {
+                            if ((gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                            {
+                                if (_bNative)
+                                {
+                                    _sResult = "FILE";
+                                }
+                                else
+                                {
+                                    _sResult = "META";
+                                }
+                                _sResult += "|0";                                
+                            }    
+                        }
+                    }
+                }
+            }
+            catch (Exception e)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("DocKIT for SharePoint Online", "6.0.0.0", e.Message);
+                // On an exception the result keeps whatever prefix was already built and gains
+                // "|0", so it can be "|0" alone or "FILE|0|0".
+                _sResult += "|0";
+            }
+            return _sResult;
+        }
+
+        /// <summary>
+        /// This method is used to retrieve the ImportFileBy state of the ExportedValues text file 
+        /// </summary>
+        /// <param name="bExportSuccessful">bExportSuccessful</param>
+        /// <param name="bNative">bNative</param>
+        /// <returns></returns>
+        private string GetImportFileUserState(bool bExportSuccessful, bool bNative)
+        {
+            // Returns "FILE|0" or "META|0" when a user import applies and gt will not handle it,
+            // otherwise an empty string; unlike the date state, both branches append "|0".
+            string _sResult = string.Empty;
+            bool _bExportSuccessful = false;
+            bool _bNative = false;
+            try
+            {
+                _bExportSuccessful = bExportSuccessful;
+                _bNative = bNative;
+                if (this.gn.Metadata != null)
+                {
+                    if (_bExportSuccessful)
+                    {
+
+                        if ((this.gn.Metadata.ImportFileCreatedBy || this.gn.Metadata.ImportFileModifiedBy) &&
+                            (gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                        {
+                            
+                            if(_bNative)
+                            {
+                                _sResult = "FILE";
+                            }
+                            else
+                            {
+                                _sResult = "META";
+                            }
+                            _sResult += "|0";
+                            
+                        }
+                    }
+                    else
+                    {
+                        if (this.gn.Metadata.ImportFolderCreatedBy || this.gn.Metadata.ImportFolderModifiedBy)
+                        {
+                            if (gt == null || (!this.gt.bbs && !this.gt.bbt))
+                            {
+                                
+                                if (_bNative)
+                                {
+                                    _sResult = "FILE";
+                                }
+                                else
+                                {
+                                    _sResult = "META";
+                                }
+                                _sResult += "|0"; 
+                            }
+                        }
+                    }
+                }
+            }
+            catch (Exception e)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("DocKIT for SharePoint Online", "6.0.0.0", e.Message);
+                _sResult += "|0";
+            }
+            return _sResult;
+        }
+
+        /// <summary>
+        /// This method is used to get the content approval status
+        /// </summary>
+        /// <param name="bExportSuccessful">bExportSuccessful</param>
+        /// <param name="exportSource">exportSource</param>
+        /// <returns></returns>
+        private string GetContentApprovalState(bool bExportSuccessful, __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 exportSource)
+        {
+            // Returns "Approved" or "Rejected" when approval status import applies, an empty
+            // string when it does not, and "Failed" if an exception occurs.
+            string _sResult = string.Empty;
+            bool _bExportSuccessful = false;
+            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 _exportFile = null;
+            try
+            {
+                _exportFile = exportSource;
+                _bExportSuccessful = bExportSuccessful;
+                if (_bExportSuccessful)
+                {
+                    // For a successful export the file approval option is checked; for the other
+                    // case the folder approval option is used.
+                    if (gn.Metadata != null && gn.Metadata.FileContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None &&
+                        (gt == null || (!this.gt.bbs && !this.gt.bbt)))
+                    {
+                        // The export source's own check chooses between the two status words; it
+                        // is called the same way in both branches.
+                        if (_exportFile.__ne8c9393ff2519c6b3e0ef511())
+                        {
+                            _sResult = "Approved";
+                        }
+                        else
+                        {
+                            _sResult = "Rejected";
+                        }
+                    }
+                }
+                else
+                {
+                    if (gn.Metadata != null && gn.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)
+                    {
+                        if (gt == null || (!this.gt.bbs && !this.gt.bbt))
+                        {
+                            if (_exportFile.__ne8c9393ff2519c6b3e0ef511())
+                            {
+                                _sResult = "Approved";
+                            }
+                            else
+                            {
+                                _sResult = "Rejected";
+                            }
+                        }
+                    }
+                }                
+            }
+            catch (Exception e)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("DocKIT for SharePoint Online", "5.7.0.0", e.Message);
+                _sResult = "Failed";
+            }
+            return _sResult;
+        }
+
+
+        /// <summary>
+        /// This method is used to get the image tag value 
+        /// </summary>
+        /// <param name="sPropertyValue">sPropertyValue</param>
+        /// <param name="bIncludeImageTag">bIncludeImageTag</param>
+        /// <returns></returns>
+        private string GetImageTagValue(string sPropertyValue, bool bIncludeImageTag)
+        {
+            // Replaces the import placeholder tags in sPropertyValue; any exception clears the
+            // result to an empty string.
+            string _sTranslatedValue = string.Empty;
+            // gl is read before the try block, so a null gl surfaces inside the try at the
+            // Contains or Replace calls and yields an empty result.
+            string _sExportLoginName = this.gl;
+            try
+            {
+                _sTranslatedValue = sPropertyValue;
+                if (bIncludeImageTag)
+                {
+                    // With bIncludeImageTag, the value tag is first rewritten to the email-value
+                    // tag, so later replacements see the email form.
+                    _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_Value]", "[Export_Dockit_Import_Email_Value]");
+                    _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_LoginName]", this.id);
+                    // DateTime.Now.ToString() uses the current culture's format, so the same run
+                    // can produce different text on machines with other regional settings.
+                    _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_Date]", System.DateTime.Now.ToString());
+                    _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_Job]", this.fs);
+                    // If the export login name already holds the email-value tag it is used as is;
+                    // otherwise its value tag is converted to the email form before insertion.
+                    if (_sExportLoginName.Contains("[Export_Dockit_Import_Email_Value]"))
+                    {
+                        _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_User]", _sExportLoginName);
+                    }
+                    else
+                    {
+                        _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_User]",  _sExportLoginName.Replace("[Export_Dockit_Import_Value]", "[Export_Dockit_Import_Email_Value]"));
+                    }
+                }
+                else
+                {
+                    // Without the image tag, the value tag is left untouched and the raw export
+                    // login name is inserted.
+                    _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_LoginName]", this.id);
+                    _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_Date]", System.DateTime.Now.ToString());
+                    _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_User]", _sExportLoginName);
+                    _sTranslatedValue = _sTranslatedValue.Replace("[Export_Dockit_Import_Job]", this.fs);
+
+                }
+            }
+            catch (Exception e)
+            {
+                _sTranslatedValue = "";
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("Get Export Image URL Tag value", "GetImageTagValue", e.Message);
+            }
+            return _sTranslatedValue;
+        }
+
+        /// <summary>
+        /// This method is used to update the meta data for the given File/Folder item.
+        /// </summary>
+        /// <param name="exportSource">The export file/folder properties</param>
+        private void UpdateFolderItemMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a exportSource)
+        {
+            try
+            {
+                // Nothing happens unless hd is set and at least one folder date, user or approval
+                // option is enabled.
+                if (hd != null)
+                {
+                    if (gn.Metadata.ImportFolderCreatedDate || gn.Metadata.ImportFolderModifiedDate || gn.Metadata.ImportFolderCreatedBy || gn.Metadata.ImportFolderModifiedBy || gn.Metadata.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)                                                                                                            
+                    {
+                        // A separate client context is built for the folder's site, so the loads
+                        // and the ExecuteQuery below go to that site.
+                        ClientContext folderClientContext = exportSource.KsvQaZ().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.KsvQaZ().__n35486bd99d56c30be7b46863());
+                        string _sServerURL = exportSource.__n67ac09b0dd1dbc46bcbe3dee();
+                        // The folder is reached through GetFileByServerRelativeUrl and its
+                        // ListItemAllFields, using the server URL from the export source.
+                        Microsoft.SharePoint.Client.File file = folderClientContext.Web.GetFileByServerRelativeUrl(_sServerURL);
+                        ListItem liFolderItem = file.ListItemAllFields;
+                        List folderList = liFolderItem.ParentList;
+                        User _currentUser = folderClientContext.Web.CurrentUser;
+                        folderClientContext.Load(_currentUser, c => c.Id);
+                        folderClientContext.Load(folderList);
+                        folderClientContext.Load(liFolderItem);
+                        // One round trip loads the current user's Id, the list and the item; the
+                        // Id is needed below when an author or editor falls back to the current
+                        // user.
+                        folderClientContext.ExecuteQuery();
+
+                        // The library settings and the live list settings are captured as JN2Mh
+                        // snapshots before any change; updates go ahead only when ol reports they
+                        // match.
+                        JN2Mh fLibrarySettings = new JN2Mh(gr);
+                        JN2Mh fListSeettings = new JN2Mh(folderList);
+                        if (fLibrarySettings.ol(fListSeettings))
+                        {
+                            // Records whether the approval status was already written during the
+                            // item update, so the separate approval step further down is skipped.
+                            bool _bContentApprovalUpdateCompletedViaItemInsert = false;
+                            bool _bDone = true;
+                            if (_bDone)
+                            {                                                                                                       // Update of Itemwise Created, Modified SystemDates and Users  
+                                if (gn.Metadata.ImportFolderCreatedDate || gn.Metadata.ImportFolderModifiedDate || gn.Metadata.ImportFolderCreatedBy || gn.Metadata.ImportFolderModifiedBy)
+                                {
+                                    // The try/finally runs on the server in one batch; the finally
+                                    // part restores the list settings even if an item update in
+                                    // the try fails.
+                                    ExceptionHandlingScope _batchScope = new ExceptionHandlingScope(folderClientContext);
+                                    using (_batchScope.StartScope())
+                                    {
+                                        using (_batchScope.StartTry())
+                                        {
+                                            // For an approved status the approval fields are
+                                            // written and the item updated first, before the list
+                                            // settings change.
+                                            if (gr.__ne8c9393ff2519c6b3e0ef511() && iu == SPContentApprovalStatusType.Approved)
+                                            {
+                                                liFolderItem[kj.Content_Approval_Status] = (int)this.iu;
+                                                liFolderItem[kj.ContentApprovalStatus] = this.iv;
+                                                liFolderItem.Update();
+                                                _bContentApprovalUpdateCompletedViaItemInsert = true;
+                                            }
+                                            else if (gr.__ne8c9393ff2519c6b3e0ef511() == false && gr.__n1c5b1d8e326d96069b1abf1a())
+                                            {
+                                                // Moderation is switched on only when gr reports the
+                                                // first condition false and the second true; the
+                                                // finally block sets it back to the snapshot value.
+                                                folderList.EnableModeration = true;
+                                                folderList.Update();
+                                            }
+                                            
+                                            // version manipulation
+                                            folderList.EnableVersioning = false;
+                                            // Versioning is turned off while dates and users are
+                                            // set; the finally block restores it from the
+                                            // snapshot.
+                                            folderList.Update();
+
+                                            if (gn.Metadata.ImportFolderCreatedDate)
+                                            {
+                                                // Same MinValue fallback as in the gt path: no UTC
+                                                // created date means the local qPBhn value is used.
+                                                if (hr.CompareTo(DateTime.MinValue) == 0)
+                                                {
+                                                    liFolderItem[kj.Created] = qPBhn;
+                                                }
+                                                else
+                                                {
+                                                    liFolderItem[kj.Created] = hr;
+                                                }
+                                            }
+                                            if (gn.Metadata.ImportFolderModifiedDate)
+                                            {
+                                                if (ht.CompareTo(DateTime.MinValue) == 0)
+                                                {
+                                                    liFolderItem[kj.Modified] = hs;
+                                                }
+                                                else
+                                                {
+                                                    liFolderItem[kj.Modified] = ht;
+                                                }
+                                            }
+
+                                            if (this.gn.Metadata.ImportFolderCreatedBy)
+                                            {
+                                                if (ii == "@@")
+                                                {
+                                                    // "@@" means no author was captured, so the current
+                                                    // user's Id loaded earlier is written.
+                                                    liFolderItem[kj.Author] = folderClientContext.Web.CurrentUser.Id;
+                                                }
+                                                else
+                                                {
+                                                    liFolderItem[kj.Author] = ii;
+                                                }
+                                            }
+                                            else
+                                            {
+                                                // The author is always written: with the created-by
+                                                // option off it is set to the current user rather
+                                                // than left unchanged. The editor below follows the
+                                                // same rule.
+                                                liFolderItem[kj.Author] = folderClientContext.Web.CurrentUser.Id;
+                                            }
+                                            if (this.gn.Metadata.ImportFolderModifiedBy)
+                                            {
+                                                if (ij == "@@")
+                                                {
+                                                    liFolderItem[kj.Editor] = folderClientContext.Web.CurrentUser.Id;
+                                                }
+                                                else
+                                                {
+                                                    liFolderItem[kj.Editor] = ij;
+                                                }
+                                            }
+                                            else
+                                            {
+                                                liFolderItem[kj.Editor] = folderClientContext.Web.CurrentUser.Id;
+                                            }
+
+                                            // When approved, moderation is switched off before the
+                                            // status is written again so the server accepts it;
+                                            // the finally block restores moderation. Pending is
+                                            // treated as already done.
+                                            if (gr.__ne8c9393ff2519c6b3e0ef511())
+                                            {
+                                                if (iu == SPContentApprovalStatusType.Approved)
+                                                {
+                                                    folderList.EnableModeration = false;
+                                                    folderList.Update();
+                                                    liFolderItem[kj.Content_Approval_Status] = (int)this.iu;
+                                                    liFolderItem[kj.ContentApprovalStatus] = this.iv;
+                                                    _bContentApprovalUpdateCompletedViaItemInsert = true;
+                                                }
+                                                else if (iu == SPContentApprovalStatusType.Pending)
+                                                {
+                                                    _bContentApprovalUpdateCompletedViaItemInsert = true;
+                                                }
+                                            }
+
+                                            liFolderItem.Update();
+                                        }
+                                        using (_batchScope.StartCatch())
+                                        {
+                                        }
+                                        using (_batchScope.StartFinally())
+                                        {
+                                            // Versioning, minor versions and moderation are
+                                            // restored from the snapshot taken before any change,
+                                            // so the list ends with its original settings.
+                                            folderList.EnableVersioning = fListSeettings.oj;    // reset back
+                                            folderList.EnableMinorVersions = fListSeettings.ok;
+                                            folderList.EnableModeration = fListSeettings.hcjhI;
+                                            folderList.Update();
+                                        }
+                                    }
+                                    // The batch, including the finally restore, is sent only here;
+                                    // ExecuteQuery throws if the server call fails.
+                                    folderClientContext.Load(liFolderItem);
+                                    folderClientContext.ExecuteQuery();
+                                }
+                            }
+                            // Approval is written as its own request only when the item path did
+                            // not already write it and a folder approval option is set.
+                            if (gr.__ne8c9393ff2519c6b3e0ef511() && _bContentApprovalUpdateCompletedViaItemInsert == false && gn.Metadata.FolderContentApprovalStatus !=  MetadataContentApprovalStatusOptions.None)           // content approval status update
+                            {
+                                    liFolderItem[kj.Content_Approval_Status] = (int)this.iu;
+                                    liFolderItem[kj.ContentApprovalStatus] = this.iv;
+                                    liFolderItem.Update();
+
+                                    folderClientContext.ExecuteQuery();
+                                
+                            }
+
+                            // A new snapshot is compared with the library settings; a mismatch
+                            // means the restore did not take effect and is only logged.
+                            JN2Mh fListSettingsRvtr = new JN2Mh(folderList);
+                            if (fLibrarySettings.ol(fListSettingsRvtr) == false)
+                            {
+                                ErrorLog.ActiveErrorLogWriter.WriteToLog("UpdateFileMetadata", "6621", "EntityRestore", "DEBUG : Entity Restore failed due to Metadata update.");
+                            }
+                        }   // if-end of LibrarySettings snap and restore
+                    }
+                } 
+            }
+            catch (Exception e)
+            {
+                // Any failure here is logged and swallowed; the folder stays as it was and the
+                // caller is not told.
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("UpdateFileMetadata", "6611", "UpdateFileMetadata", e.Message);
+            }            
+        }
+
+		/// <summary>
+        /// module TaskRunnerEventSource
+        /// </summary>
+        public __nd696e69bc17857f94b8e2375.mjAlQ TaskRunnerEventSource
+        {
+            get
+            {
+                return this.C2TRfZ;
+            }
+        }
+
+		/// <summary>
+        /// This property points to the export result
+        /// </summary>
+        public Pelvera.DocKIT.AllList.Updating.Schema.ExportProcessResult baz
+        {
+             get
+            {
+                return this.jb;
+            }
+        }
+
+        /// <summary>
+        /// This method is used to create the task activity persistence objects
+        /// </summary>
+        /// <param name="activityLogPath">activityLogPath</param>
+        /// <returns></returns>
+        public bool CreateTaskActivityPersistance(string activityLogPath)
+        {
+            // Opens TaskLog.txt, ErrorLog.txt and Dlm.txt under activityLogPath plus the
+            // ErrorLogPath subfolder; returns false and logs if any step throws.
+            bool blnReturn = false;
+            try
+            {
+                // activityLogPath is joined to the subpath by plain string concatenation, so it
+                // must already end with a path separator if the subpath does not begin with one.
+                this.vnGfXZ = activityLogPath + Pelvera.DocKIT.CollectorRuntimes.ErrorLogPath;
+                // ft is set here but is not used anywhere else in this method.
+                ft =activityLogPath + Pelvera.DocKIT.CollectorRuntimes.TaskLogPath;
+                if (!System.IO.Directory.Exists(this.vnGfXZ))
+                {
+                    System.IO.Directory.CreateDirectory(this.vnGfXZ);
+                }
+
+                // An empty JetTextDelimiter falls back to a tab; the writers below repeat the same
+                // fallback so header and rows always share one separator.
+                string sDelim = Pelvera.Windows.Application.Usage.Product.JetTextDelimiter;
+                if (sDelim == string.Empty)
+                {
+                    sDelim = "\t";
+                }
+                
+                // append is false, so each call overwrites any existing log from an earlier run.
+                // Files are written as UTF-16 (Encoding.Unicode).
+                iw = new System.IO.StreamWriter(this.vnGfXZ + "TaskLog.txt", false, System.Text.Encoding.Unicode);
+                // The header column order must match the order of values written by WriteData and
+                // WriteError.
+                iw.WriteLine(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ChronologicalSequenceNo)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.Task)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.DateTimeStamp)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.UserComputerStamp)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ExportedValues)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ErrorNo)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ErrorCategory)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ErrorDescription)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.AttemptNo)
+                    );
+                iw.Flush();
+                ix = new System.IO.StreamWriter(this.vnGfXZ + "ErrorLog.txt", false, System.Text.Encoding.Unicode);
+                ix.WriteLine(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ChronologicalSequenceNo)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.Task)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.DateTimeStamp)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.UserComputerStamp)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ExportedValues)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ErrorNo)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ErrorCategory)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.ErrorDescription)
+                    + sDelim + Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.AttemptNo)
+                    );
+                ix.Flush();
+                iy = new System.IO.StreamWriter(this.vnGfXZ + "Dlm.txt", false, System.Text.Encoding.Unicode);
+                // Dlm.txt gets no header now because its columns depend on the first DataRow;
+                // WriteDlm writes the header while ja is true.
+                this.ja = true; // header of dlm.txt is written with the first record
+                iy.Flush();
+                blnReturn = true;
+            }
+            catch (Exception e)
+            {
+                blnReturn = false;
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("DefaultRuntime", "CreateTaskActivityPersistance", e.Message);
+            }
+            return blnReturn;
+        }
+
+        /// <summary>
+        /// This method is used to close the task activity persistence objects
+        /// </summary>
+        /// <returns></returns>
+        public bool CloseTaskActivityPersistance()
+        {
+            // task log text file manipulation
+            this.iw.Flush();
+            // Throws NullReferenceException if the writers were never opened or were already
+            // closed, since none of them is checked for null first.
+            this.iw.Close();
+            this.iw.Dispose();
+            this.iw = null;
+            // error log text file manipulation
+            this.ix.Flush();
+            this.ix.Close();
+            this.ix.Dispose();
+            this.ix = null;
+            this.iy.Flush();
+            this.iy.Close();
+            this.iy.Dispose();
+            this.iy = null;
+            this.ZKG82Z = null;
+            this.S7Jev.Dispose();
+            this.S7Jev = null;
+            // jb, the export result returned by baz, is disposed here, so baz returns null after
+            // this call.
+            this.jb.Dispose();
+            this.jb = null;
+            return true;
+        }
+
+		/// <summary>
+        /// This method is used to determine if an export can be resumed (whether counting as an error)
+        /// </summary>
+        public bool bba
+        {
+            get
+            {
+                // A job stays resumable until the same error number (jd equal to bWxRE) has been
+                // counted 1000 times; any other error number leaves it resumable.
+                if (this.jd == bWxRE)
+                {
+                    if (this.L5xk8Z >= 1000)
+                    {
+                        // no longer resumable as a job can throw error only upto 1000 time
+                        return false;
+                    }
+                    return true;
+                }
+                else
+                {
+                    // resumable if error does not match
+                    return true;
+                }
+            }
+        }
+
+		/// <summary>
+        /// Method used to check ErrorNumber parameter and increment the error count
+        /// </summary>
+        public void sLX8l()
+        {
+            try
+            {
+                // Checking whether the specific actual error needs to be counted as errors or not
+                if (gn.ErrorNumbers.Contains(this.bWxRE))
+                {
+                    if (this.jd == bWxRE && this.gn.Metadata.CountAsError)
+                    {
+                        L5xk8Z++;
+                    }
+                    else
+                    {
+                        // The first occurrence of a counted error sets the counter to 0, so the
+                        // 1000 limit in bba is reached on the 1001st consecutive occurrence.
+                        L5xk8Z = 0;
+                        this.jd = bWxRE;
+                    }
+                }
+                else
+                {
+                    L5xk8Z = 0;
+                    this.jd = bWxRE;
+                }
+            }
+            catch (Exception e)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("DefaultRuntime", "IncrementErrorCount()", e.Message);
+            }
+        }
+
+        /// <summary>
+        /// This method is used to determine if any file is exported
+        /// </summary>
+        public bool bbb
+        {
+            get
+            {
+                return this.iz;
+            }
+        }
+
+		/// <summary>
+        /// Method used to write data into logger text files
+        /// </summary>
+        private void WriteData()
+        {
+            try
+            {
+                string sTxtEnclosure = Pelvera.Windows.Application.Usage.Product.JetTextDelimiter;
+                if (sTxtEnclosure == string.Empty)
+                {
+                    sTxtEnclosure = "\t";
+                }                
+                if (this.iw != null)
+                {
+                    // Argument 0 is the separator; arguments 1 to 9 are the quoted columns in the
+                    // same order as the TaskLog.txt header.
+                    iw.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}"
+                        , sTxtEnclosure
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jn)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(bWxRE)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.xmw2z)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.XxJjXZ)
+                        );
+                    iw.Flush();
+                    // A negative error number or a non-empty error text counts as a failure; it
+                    // increments both failure counters, copies the row to ErrorLog.txt and updates
+                    // the resumption counter.
+                    if (this.bWxRE < 0 || this.xmw2z != string.Empty) // if an error has occured (other than informational update)
+                    {
+                        // this is a failed export - switch failed counter
+                        HFGYp++;
+                        this.MUwWw++;
+                        // Persist error log when it have error messages
+                        this.WriteError();
+                        // increment error counter for resumption control
+                        this.sLX8l();
+                    }
+                    // Status "1300" is reported through nk, then the error columns are cleared so
+                    // the next record does not carry this row's errors.
+                    zU60U = UpdateResult.Incomplete;
+                    jl = "1300";
+                    this.nk();
+                    jl = string.Empty;
+                    xmw2z = string.Empty;
+                    XxJjXZ = string.Empty;
+                }
+            }
+            catch (Exception e)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("DefaultRuntime", "WriteData", e.Message);
+            }
+        }
+
+        /// <summary>
+        /// Method used to write in error log file
+        /// </summary>
+        private void WriteError()
+        {
+            try
+            {
+                string sTxtEnclosure = Pelvera.Windows.Application.Usage.Product.JetTextDelimiter;
+                if (sTxtEnclosure == string.Empty)
+                {
+                    sTxtEnclosure = "\t";
+                }
+                if (this.ix != null)
+                {
+                    // Uses the same column order as the TaskLog.txt line, so both files share one
+                    // layout.
+                    ix.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}"
+                    , sTxtEnclosure
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jm)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jk)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jn)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(bWxRE)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.xmw2z)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.XxJjXZ));
+                    ix.Flush();
+                }
+            }
+            catch (Exception e)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("DefaultRuntime", "WriteError", e.Message);
+            }
+        }
+
+        /// <summary>
+        /// Method used to write in dlm file
+        /// </summary>
+        /// <param name="_row">_row</param>
+        /// <param name="_bUploadedBarExceedLimit">_bUploadedBarExceedLimit</param>
+        private void WriteDlm(DataRow _row, string _bUploadedBarExceedLimit)
+        {
+            try
+            {
+                string sTxtEnclosure = Pelvera.Windows.Application.Usage.Product.JetTextDelimiter;
+                if (sTxtEnclosure == string.Empty)
+                {
+                    sTxtEnclosure = "\t";
+                }
+
+                if (this.iy != null && _row != null)
+                {
+                    // The header is built from the first row's table columns; later rows must have
+                    // the same columns in the same order or the file will not line up.
+                    if (this.ja) // for header
+                    {
+                        foreach (DataColumn dc in _row.Table.Columns)
+                        {
+                            iy.Write(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(dc.ColumnName) + sTxtEnclosure);
+                        }
+                        iy.WriteLine(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(Pelvera.DocKIT.CollectorTags.MultipleBarcodesFoundInRecord));
+                        this.ja = false;
+                    }
+                    foreach (DataColumn dc in _row.Table.Columns)
+                    {
+                        // Each cell is written followed by the separator, and the barcode flag
+                        // forms the last column on both the header and data lines.
+                        iy.Write(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(_row[dc]) + sTxtEnclosure);
+                    }
+                    iy.WriteLine(Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(_bUploadedBarExceedLimit));
+                    iy.Flush();
+                }
+            }
+            catch (Exception e)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("ProcessErrorLog", "WriteINV", e.Message);
+            }
+        }
+
+		/// <summary>
+        /// Method used to initialise trace varaibles
+        /// </summary>
+        private void InitializeTraceVariables()
+        {
+            // Resets all counters and clears the error columns at the start of a run; jm records
+            // the start time, which is written in every log row.
+            this.SYKVk = 0;
+            this.jq = 0;
+            VQ4KzZ = 0;
+            WgTMFZ = 0;
+            this.jx = 0;
+            this.jy = 0;
+
+            this.jz = 0;
+            this.jw = 0;
+            W6a8KZ = 0;
+
+            this.MUwWw = 0;
+            this.kb = 0;
+            // exception and error counters
+            this.kc = 0;
+            this.kd = 0;
+
+            // Counting of failed files
+            this.HFGYp = 0;
+            zU60U = UpdateResult.Incomplete;
+            
+            // reset error log columns
+            xmw2z = string.Empty;
+            XxJjXZ = string.Empty;
+            jl = string.Empty;
+            this.jm = System.DateTime.Now;
+        }
+
+		/// <summary>
+        /// This method is used to send the processed values to the TaskRunner event source
+        /// </summary>
+        private void CalculateProcessedValue()
+        {
+            try
+            {
+                // Calculate progress percentage in current batch
+
+                if (this.kg)
+                {
+                    // Progress is the current batch index ke times NEChGZ plus the share of j1TU1Z
+                    // over kf. kf of 0 gives infinity or NaN, and the (int) cast below then gives
+                    // an undefined value.
+                    this.Wu0LBZ = (Convert.ToDouble(this.NEChGZ) * this.ke) + ((double)this.j1TU1Z / (double)this.kf);
+                }
+
+                string nextPercentage = this.kf.ToString();
+
+                // The batch number is shown as ke + 1, so the first batch (ke = 0) reads as 1.
+                string percentageStatus = String.Format(Queries.BatchStatus, (this.ke + 1).ToString(), this.kf.ToString());
+
+                string successTextInfo = String.Format(Queries.ExportTraceText, VQ4KzZ.ToString(), jz.ToString());
+                string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
+                string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
+
+                this.C2TRfZ.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.Wu0LBZ, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
+            }
+            catch (Exception e)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("DefaultRuntime", "CalculateProcessedValue", e.Message);
+            }
+        }
+
+        /// <summary>
+        /// This method is used to get the document url
+        /// </summary>
+        /// <param name="exportObject">exportObject</param>
+        private void GetDocUrl(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb exportObject)
+        {
+            if(exportObject != null)
+            {
+                try
+                {
+                    // Both URLs are cleared first so a failure below cannot leave values from the
+                    // previous item.
+                    jo = string.Empty;  // reset server file url
+                    jp = string.Empty;  // reset export URL
+                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a _exportFile;
+                    __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b _exportFolder;
+
+                    // The exact type is compared, so a subclass of either type matches neither
+                    // branch and both URLs stay empty.
+                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(exportObject.GetType()))
+                    {
+                        _exportFile = exportObject as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
+                        // When the file equals gr's own item, the values come from gr, and jn is
+                        // set only in this branch.
+                        if (_exportFile.Equals(gr.TsD6oZ()))        // sharepoint model
+                        {
+                            jo = this.gr.KsvQaZ().__n35486bd99d56c30be7b46863();
+                            jp = this.gr.BYp5WZ();
+                            jn = this.gr.__nb51a80b70327edd44be69cbd().ToString();
+                        }
+                        else
+                        {
+                            jo = _exportFile.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(); 
+                            // A non-empty gy names a property whose value is used as the export
+                            // URL; an empty result falls back to RpBinZ. gy must not be null,
+                            // because Trim is called on it.
+                            if (string.IsNullOrEmpty(gy.Trim()) == false)
+                            {
+                                jp = (_exportFile.TqrxlZ() != null) ? _exportFile.TqrxlZ()[gy].ToString() : string.Empty;                                
+                            }
+                            if(string.IsNullOrEmpty(jp))
+                            {
+                                jp = _exportFile.RpBinZ();
+                            }
+                        }
+                    }
+                    else if(typeof(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b).Equals(exportObject.GetType()))
+                    {
+                        _exportFolder = exportObject as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
+                        jo = _exportFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(); 
+                        if (string.IsNullOrEmpty(gy.Trim()) == false)
+                        {
+                            jp = (_exportFolder.TqrxlZ() != null) ? _exportFolder.TqrxlZ()[gy].ToString() : string.Empty;
+                        }
+                        if (string.IsNullOrEmpty(jp))
+                        {
+                            // For folders the fallback is gx when set, otherwise RpBinZ.
+                            jp = (string.IsNullOrEmpty(gx)) ? _exportFolder.RpBinZ() : gx;
+                        }
+                    }
+                }
+                catch (Exception e)
+                {
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("GetDocUrl", "CFN4", e.Message, this.gy);
+                }
+            }
+            else
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("GetDocUrl", "CFN4", "NA, export object is null");
+                jo = string.Empty;
+                jp = string.Empty;
+            }            
+        }
+
+        /// <summary>
+        /// This method is used to append the given error description to the xmw2z and xxjjxz variables to be written to the error log
+        /// </summary>
+        /// <param name="message">message</param>
+        /// <param name="bAppendNewLine">bAppendNewLine</param>
+        private void AppendErrorDescription(string message, bool bAppendNewLine)
+        {
+            if (!string.IsNullOrEmpty(message))
+            {
+                // append to xmw2z
+                if (bAppendNewLine)
+                {
+                    // With bAppendNewLine, messages build xmw2z one per line, with no duplicate
+                    // newline when the text already ends with one.
+                    if (xmw2z != string.Empty)
+                    {
+                        if (!xmw2z.EndsWith(System.Environment.NewLine))
+                        {
+                            xmw2z += System.Environment.NewLine;
+                        }
+                    }
+                    xmw2z += message;
+                }
+                else
+                {
+                    // Otherwise the message goes to XxJjXZ on its own line, indented by two spaces
+                    // unless it already starts with them.
+                    if (!string.IsNullOrEmpty(XxJjXZ))
+                    {
+                        XxJjXZ +=  System.Environment.NewLine;
+                    }
+                    if (!message.StartsWith("  "))
+                    {
+                        message = "  " + message;
+                    }
+                    XxJjXZ += message;
+                }
+            }
+        }
+
+		/// <summary>
+        /// This property points to the Library Settings
+        /// </summary>
+        public Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings bbc
+        {
+            get
+            {
+                return KBiSCZ;
+            }
+        }
+
+		/// <summary>
+        /// Method to load library settings for import
+        /// </summary>
+        private void LoadLibrarySettings()
+        {
+            // Creates a new LibrarySettings object on each call and copies its parts into separate
+            // fields, so those fields refer to this new object's members.
+            KBiSCZ = new LibrarySettings();
+            this.je = KBiSCZ.ExportLibraryPair;
+
+            Q1G7D = KBiSCZ.Library;
+            UwP4Y = KBiSCZ.AssociatedField;
+            lOsF0Z = KBiSCZ.ContentType;
+            this.jf = KBiSCZ.LibraryColumn;
+            this.jg = KBiSCZ.ExternalContentType;
+        }
+    }
+}

@@ -1,0 +1,824 @@
+#region Namespaces
+
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.Text;
+using System.Data;
+using Pelvera.DocKIT.AllList.Updating.Model;
+using Pelvera.DocKIT.Controls;
+
+#endregion
+
+namespace nxZDiZ
+{
+    public partial class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    {
+        private void InitializeImportConditionTable()
+        {
+            try
+            {
+                // Either flag turns on the whole import-condition path. The row setters check the
+                // same pair.
+                this.ge = this.fl.UpdateRuleSettings.ApplyImportCondition;
+                this.ZISES = this.fl.DeleteRuleSettings.ApplyImportCondition;
+
+                if (this.ge || this.ZISES)
+                {
+                    // Without an imported table, only the fixed and custom columns are used.
+                    this.XDP31 = new DataTable();
+
+                    if (this.ooBIY != null)
+                    {
+                        // Clone copies only the schema, never the rows. Every imported column gets
+                        // the suffix so its name cannot clash with the fixed file-property columns
+                        // added below or with the custom field columns. The rename must run before
+                        // those columns are added, because the loop only covers the cloned ones.
+                        this.XDP31 = this.ooBIY.Clone();
+                        foreach (DataColumn column in this.XDP31.Columns)
+                            column.ColumnName += u.aaj();
+                    }
+
+                    this.XDP31.Columns.Add(new DataColumn(u.ya(), typeof(DateTime)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yc(), typeof(DateTime)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yb(), typeof(DateTime)));
+                    this.XDP31.Columns.Add(new DataColumn(u.ye(), typeof(DateTime)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yf(), typeof(double)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yg(), typeof(string)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yh(), typeof(string)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yi(), typeof(string)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yj(), typeof(string)));
+                    this.XDP31.Columns.Add(new DataColumn(u.ym(), typeof(string)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yk(), typeof(string)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yl(), typeof(string)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yn(), typeof(string)));
+                    this.XDP31.Columns.Add(new DataColumn(u.yo(), typeof(string)));
+
+                    try
+                    {
+                        List<UpdateRules> updateRules = this.fl.metadataRules;
+                        List<DeleteRules> deleteRules = this.fl.deleteRules;
+
+                        // A null or empty rule list leaves the filter for that action unset.
+                        if (updateRules != null && updateRules.Count > 0)
+                        {
+                            this.BuildUpdateRuleFilter(updateRules);
+                        }
+
+                        if (deleteRules != null && deleteRules.Count > 0)
+                        {
+                            this.BuildDeleteRuleFilter(deleteRules);
+                        }
+                    }
+                    catch (Exception ex)
+                    {
+                        // Errors in building the filters are logged here so that the table set up
+                        // above is kept.
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aak(), ex.Message);
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aal(), ex.Message);
+            }
+        }
+
+        private void BuildUpdateRuleFilter(List<UpdateRules> rules)
+        {
+            try
+            {
+                StringBuilder filter = new StringBuilder();
+                this.gf = true;
+                foreach (UpdateRules updateRules in rules)
+                {
+                    if (!string.IsNullOrEmpty(updateRules.InternalRule))
+                    {
+                        filter.Append(updateRules.InternalRule + u.vz());
+
+                        int i = updateRules.InternalRule.IndexOf(u.zh());
+                        int j = updateRules.InternalRule.IndexOf(u.aaf());
+
+                        // Takes the text between the first u.zh() and the first u.aaf() as the
+                        // column name. If either marker is absent, or they come in the other
+                        // order, Substring throws. The catch then logs it, and gg keeps whatever
+                        // the earlier rules already built.
+                        string name = updateRules.InternalRule.Substring(i + 1, j - (i + 1)).Trim();
+                        // A rule on a suffixed custom-field column clears gf. The four listed
+                        // fixed columns are excluded from this even though their names match the
+                        // suffix test.
+                        if (name.EndsWith(u.zf(), StringComparison.InvariantCultureIgnoreCase) && name != u.yg() && name != u.ym() && name != u.yf() && name != u.yh())
+                        {
+                            this.gf = false;
+                        }
+                    }
+                    else if (updateRules.SubRules.Operator == u.zy())
+                    {
+                        MetadataSubRules subRule = updateRules.SubRules;
+                        if (subRule.InternalName == u.ya())
+                        {
+                            // true marks a created-date reference and false a modified-date
+                            // reference. ApplyDateFilters reads this flag to pick which token to
+                            // replace.
+                            this.i1asq.Add(new wWY9R(subRule.Value, true));
+                        }
+                        else if (subRule.InternalName == u.yb())
+                        {
+                            this.i1asq.Add(new wWY9R(subRule.Value, false));
+                        }
+                        // The built expression is written back onto the rule object, so later
+                        // passes see a filled InternalRule and take the first branch instead.
+                        updateRules.InternalRule = subRule.Relation + u.zh() + subRule.InternalName + u.aah() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                        filter.Append(updateRules.InternalRule + u.vz());
+                    }
+
+                    // This runs on every pass, so gf also stays false whenever the folder content
+                    // type option is DoNotShowContentType.
+                    this.gf = this.gf && fl.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
+                    // gg is rewritten on every pass with the filter built so far. After the loop
+                    // it holds the full expression. After an exception it holds only the rules
+                    // that completed.
+                    this.gg = filter.ToString().Trim();
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aai(), ex.Message);
+            }
+        }
+
+        private void BuildDeleteRuleFilter(List<DeleteRules> rules)
+        {
+            try
+            {
+                StringBuilder filter = new StringBuilder();
+                // This resets the same gf that BuildUpdateRuleFilter sets.
+                // InitializeImportConditionTable calls the delete builder second, so when delete
+                // rules exist their result is the one that stays.
+                this.gf = true;
+                foreach (DeleteRules deleteRules in rules)
+                {
+                    // The text and separator are appended before the empty check, so an empty
+                    // InternalRule still adds a separator to the delete filter.
+                    filter.Append(deleteRules.InternalRule + u.vz());
+                    if (!string.IsNullOrEmpty(deleteRules.InternalRule))
+                    {
+                        int i = deleteRules.InternalRule.IndexOf(u.zh());
+                        int j = deleteRules.InternalRule.IndexOf(u.aaf());
+
+                        string name = deleteRules.InternalRule.Substring(i + 1, j - (i + 1)).Trim();
+                        if (name.EndsWith(u.zf(), StringComparison.InvariantCultureIgnoreCase) && name != u.yg() && name != u.ym() && name != u.yf() && name != u.yh())
+                        {
+                            this.gf = false;
+                        }
+                    }
+                    this.gf = this.gf && fl.Metadata.FolderContentTypeOption != ContentTypeOptions.DoNotShowContentType;
+                    // The delete expression is kept in NcQwL, apart from the update expression in
+                    // gg.
+                    this.NcQwL = filter.ToString().Trim();
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.aag(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Adds one suffixed column for each custom field, skipping the excluded field. The
+        /// Contains check means a repeated call does not add the same column twice.
+        /// </summary>
+        private void AddCustomFieldColumns()
+        {
+            try
+            {
+                if (this.XDP31 != null)
+                {
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                    {
+                        if (field.q4CKF() && field.d6vDpZ() != u.xn() && !this.XDP31.Columns.Contains(field.d6vDpZ() + u.xp()))
+                        {
+                            // The column type follows the field type: DateTime, Number (int),
+                            // Currency (double), and string for all other types.
+                            if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(DateTime)));
+                            else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(int)));
+                            else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
+                            else
+                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(string)));
+                        }
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.aae(), ex.Message);
+            }
+        }
+
+        private void ValidateMetadataRules()
+        {
+            bool isFound = false;
+            bool flag = true;
+            StringBuilder filter = new StringBuilder();
+            try
+            {
+                this.umLokZ = true;
+                List<UpdateRules> updateRules = this.fl.metadataRules;
+                foreach (UpdateRules rule in updateRules)
+                {
+                    if (rule.SubRules != null)
+                    {
+                        // Only rules that have no InternalRule yet are built here. Rules that
+                        // already carry an expression are appended to the filter unchanged.
+                        if (string.IsNullOrEmpty(rule.InternalRule))
+                        {
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                            {
+                                // Matching is by display name. The first field that matches is
+                                // used, and the break below ends the search.
+                                if (field.ytPx1Z() == rule.SubRules.DisplayName)
+                                {
+                                    isFound = true;
+                                    if (this.IsTypeCompatible(field.__nb0abfb095c5eae6afe17cf63(), rule.SubRules.Type))
+                                    {
+                                        MetadataSubRules subRules = rule.SubRules;
+                                        // Both names are switched to the suffixed forms, so the
+                                        // expression points at the columns that
+                                        // AddCustomFieldColumns created.
+                                        subRules.DisplayName = field.ytPx1Z() + u.zf();
+                                        subRules.InternalName = field.d6vDpZ() + u.xp();
+                                        if (subRules.Operator == u.zg() || subRules.Operator == u.axs())
+                                        {
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + rule.SubRules.InternalName + u.zi() + rule.SubRules.Operator;
+                                        }
+                                        else if (subRules.Operator == u.zj())
+                                        {
+                                            // The value is wrapped with u.to() only at the end, at
+                                            // the start, or at both ends, depending on the
+                                            // operator. All three use the same comparison text,
+                                            // u.zk().
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value + u.to());
+                                        }
+                                        else if (subRules.Operator == u.zl())
+                                        {
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value);
+                                        }
+                                        else if (subRules.Operator == u.zm())
+                                        {
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to());
+                                        }
+                                        else if (subRules.Operator == u.zn())
+                                        {
+                                            // This builds three alternatives in one group, each
+                                            // testing the same column against a differently
+                                            // wrapped value.
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to()) + u.zt();
+                                        }
+                                        else if (DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
+                                        {
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.zu() + dateTime.ToString(u.yd()) + u.xh();
+                                        }
+                                        else if (subRules.Type == u.xq() || subRules.Type == u.xr())
+                                        {
+                                            // Number and Currency values are appended unquoted.
+                                            // All other values go through the quoting helper.
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + subRules.Value;
+                                        }
+                                        else
+                                        {
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
+                                        }
+                                    }
+                                    else
+                                    {
+                                        // umLokZ goes false on the first problem and stays false.
+                                        // The messages collect in fy so all problems can be shown
+                                        // together.
+                                        this.umLokZ = false;
+                                        this.fy = this.fy + u.zv() + rule.SubRules.DisplayName + u.zw();
+                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), u.zv() + rule.SubRules.DisplayName + u.zw());
+                                    }
+                                    // The break skips the reset below, so isFound stays true only
+                                    // for the field that matched.
+                                    break;
+                                }
+                                // The reset runs for every field that does not match. If no field
+                                // matches, isFound is false after the loop.
+                                isFound = false;
+                            }
+                        }
+                        else
+                        {
+                            MetadataSubRules subRule = rule.SubRules;
+                            if (subRule.Operator == u.zy())
+                            {
+                                isFound = true;
+                                flag = false;
+                                // A reference rule is valid only when its value names a column of
+                                // the imported table. With no imported table it always fails.
+                                flag = this.ooBIY != null && this.ooBIY.Columns.Contains(subRule.Value);
+                            }
+                            else
+                            {
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), u.zz());
+                            }
+                        }
+                        if (!isFound)
+                        {
+                            this.umLokZ = false;
+                            this.fy = this.fy + u.aaa() + rule.SubRules.DisplayName + u.aab();
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.DisplayName + u.aab());
+                        }
+                        // flag is assigned only in the reference branch, so its last value also
+                        // applies to the rules that come after it.
+                        if(!flag)
+                        {
+                            this.umLokZ = false;
+                            this.fy = this.fy + u.aaa() + rule.SubRules.Value + u.aac();
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), u.aaa() + rule.SubRules.Value + u.aad());
+                        }
+                    }
+                    filter.Append(rule.InternalRule + u.vz());
+                    // As in the builders, gg holds the cumulative filter after each rule.
+                    this.gg = filter.ToString().Trim();
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.zx(), ex.Message);
+            }
+        }
+
+        private bool IsTypeCompatible(string sharePointType, string dbType)
+        {
+            bool result = false;
+            try
+            {
+                if (dbType != null)
+                {
+                    // The lookup map is built once, on first use, and kept on s for later calls.
+                    if (s.tSE4pZ == null)
+                    {
+                        s.tSE4pZ = new Dictionary<string, int>(10)
+                        {
+                            {
+                                u.yx(),
+                                0
+                            },
+                            {
+                                u.yy(),
+                                1
+                            },
+                            {
+                                u.yz(),
+                                2
+                            },
+                            {
+                                u.za(),
+                                3
+                            },
+                            {
+                                u.zb(),
+                                4
+                            },
+                            {
+                                u.xo(),
+                                5
+                            },
+                            {
+                                u.xq(),
+                                6
+                            },
+                            {
+                                u.xr(),
+                                7
+                            },
+                            {
+                                u.zc(),
+                                8
+                            },
+                            {
+                                u.zd(),
+                                9
+                            }
+                        };
+                    }
+                    int num;
+                    // The types fall into five groups: 0-2, 3-4, 5 alone, 6-7 and 8-9. A rule type
+                    // is compatible with any SharePoint type in its own group.
+                    if (s.tSE4pZ.TryGetValue(dbType, out num))
+                    {
+                        switch (num)
+                        {
+                            case 0:
+                            case 1:
+                            case 2:
+                                {
+                                    string sharePointName = sharePointType;
+                                    result = (sharePointName == u.yx() || sharePointName == u.yy() || sharePointName == u.yz());
+                                    break;
+                                }
+                            case 3:
+                            case 4:
+                                {
+                                    string sharePointName = sharePointType;
+                                    result = (sharePointName == u.za() || sharePointName == u.zb());
+                                    break;
+                                }
+                            case 5:
+                                {
+                                    string sharePointName = sharePointType;
+                                    result = (sharePointName == u.xo());
+                                    break;
+                                }
+                            case 6:
+                            case 7:
+                                {
+                                    string sharePointName = sharePointType;
+                                    result = (sharePointName == u.xq() || sharePointName == u.xr());
+                                    break;
+                                }
+                            case 8:
+                            case 9:
+                                {
+                                    string sharePointName = sharePointType;
+                                    result = (sharePointName == u.zc() || sharePointName == u.zd());
+                                    break;
+                                }
+                        }
+                    }
+                    else
+                    {
+                        // A database type that is not in the map is accepted without a check.
+                        result = true;
+                    }
+                }
+                else
+                {
+                    // A null database type is always accepted.
+                    result = true;
+                }
+            }
+            catch (Exception ex)
+            {
+                // Any exception counts as incompatible, so the rule is reported and not built.
+                result = false;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.ze(), ex.Message);
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Prepares for the next item. It drops the pending row and any rows in the table, and
+        /// restores the filter template from gg.
+        /// </summary>
+        private void ResetFilterRow()
+        {
+            try
+            {
+                this.qyHdm = false;
+                if (this.qFzLeZ != null)
+                {
+                    // The row came from NewRow and was never added, so Delete only discards it.
+                    // Setting it to null makes the next setter create a fresh row.
+                    this.qFzLeZ.Delete();
+                    this.qFzLeZ = null;
+                }
+                if (this.XDP31 != null)
+                {
+                    this.XDP31.Rows.Clear();
+                }
+                // Date placeholders are replaced in xG2kgZ. Resetting it to gg keeps the values of
+                // one item out of the next.
+                this.xG2kgZ = this.gg;
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.yw(), ex.Message);
+            }
+        }
+
+        private void ApplyDateFilters()
+        {
+            string expression = string.Empty;
+            try
+            {
+                // The work always starts from the template gg, so each call replaces tokens
+                // against the original text.
+                expression = this.gg;
+
+                foreach (wWY9R dateRule in this.i1asq)
+                {
+                    // Each date rule has its own try, so one bad value does not stop the rest from
+                    // being replaced.
+                    try
+                    {
+                        if (dateRule.nq)
+                        {
+                            string createdToken = u.yr() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateRule.np);
+                            if (expression.Contains(createdToken))
+                            {
+                                DateTime CreatedDate = DateTime.Now;
+                                // This reads from fe using the column name the rule refers to. A
+                                // value that does not parse is replaced by the current time.
+                                if (!DateTime.TryParse(this.fe[dateRule.np].ToString(), out CreatedDate))
+                                {
+                                    CreatedDate = DateTime.Now;
+                                }
+                                // Every occurrence of the token is replaced by a formatted date
+                                // literal.
+                                expression = expression.Replace(createdToken, u.ys() + CreatedDate.ToString(u.yd()) + u.xh());
+                                // qyHdm records that the expression now depends on the row's date
+                                // values.
+                                this.qyHdm = true;
+                            }
+                        }
+                        else
+                        {
+                            string modifiedToken = u.yt() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateRule.np);
+                            if (expression.Contains(modifiedToken))
+                            {
+                                DateTime ModifiedDate = DateTime.Now;
+                                if (!DateTime.TryParse(this.fe[dateRule.np].ToString(), out ModifiedDate))
+                                {
+                                    ModifiedDate = DateTime.Now;
+                                }
+                                expression = expression.Replace(modifiedToken, u.yu() + ModifiedDate.ToString(u.yd()) + u.xh());
+                                this.qyHdm = true;
+                            }
+                        }
+                    }
+                    catch (Exception ex)
+                    {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.yv(), ex.Message);
+                    }
+                }
+                this.xG2kgZ = expression;
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.yv(), ex.Message);
+            }
+        }
+
+        private void SetImportRowValues(DataRow dr)
+        {
+            if (this.ge || this.ZISES)
+            {
+                try
+                {
+                    if (this.XDP31 != null)
+                    {
+                        if (this.qFzLeZ == null)
+                            this.qFzLeZ = this.XDP31.NewRow();
+
+                        if (dr != null)
+                        {
+                            object[] itemArray = dr.ItemArray;
+                            // ItemArray is assigned by position. This lines up only because XDP31
+                            // was cloned from ooBIY, so the imported columns come first and in the
+                            // same order. The file-property and custom columns after them are left
+                            // as they were.
+                            this.qFzLeZ.ItemArray = itemArray;
+                        }
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.yq(), ex.Message);
+                }
+            }
+        }
+
+        private void SetFileProperties(DateTime createddate, DateTime modifieddate, double fileSize, string createdBy, string modifiedBy, string internalurl, string externalUrl, string documentrelativerurl, string fileName, string title, string documentversion, bool flag)
+        {
+            DateTime new_createddate = DateTime.MinValue;
+            DateTime new_modifiedddate = DateTime.MinValue;
+
+            if (this.ge || this.ZISES)
+            {
+                try
+                {
+                    if (this.XDP31 != null)
+                    {
+                        if (this.qFzLeZ == null)
+                        {
+                            this.qFzLeZ = this.XDP31.NewRow();
+                        }
+
+                        // Both dates are moved back by the offset in minutes from fq.b3xyB(). For
+                        // example, an offset of 60 turns 10:30 into 9:30.
+                        new_createddate = createddate.AddMinutes(-fq.b3xyB());
+                        new_modifiedddate =  modifieddate.AddMinutes(-fq.b3xyB());
+
+                        // These columns get only the date part. The short date string is converted
+                        // back to a DateTime at midnight when stored.
+                        qFzLeZ[u.ya()] = new_createddate.ToShortDateString();
+                        qFzLeZ[u.yb()] = new_modifiedddate.ToShortDateString();
+
+                        // With no author, the full date-time columns are set to DateTime.MinValue
+                        // and not the real dates.
+                        if (string.IsNullOrEmpty(createdBy))
+                        {
+                            qFzLeZ[u.yc()] = DateTime.MinValue.ToString(u.yd());
+                            qFzLeZ[u.ye()] = DateTime.MinValue.ToString(u.yd());
+                        }
+                        else
+                        {
+                            qFzLeZ[u.yc()] = new_createddate.ToString(u.yd());
+                            qFzLeZ[u.ye()] = new_modifiedddate.ToString(u.yd());
+                        }
+
+                        // The size is stored as the result of kn, not the raw byte count.
+                        qFzLeZ[u.yf()] = kn(fileSize);
+                        // Both author columns are cleared first, so only the one picked by flag
+                        // holds createdBy and the other stays empty.
+                        qFzLeZ[u.yg()] = string.Empty;
+                        qFzLeZ[u.yh()] = string.Empty;
+
+                        if (flag)
+                            qFzLeZ[u.yh()] = createdBy;
+                        else
+                            qFzLeZ[u.yg()] = createdBy;
+
+                        qFzLeZ[u.yj()] = internalurl;
+                        qFzLeZ[u.ym()] = externalUrl;
+                        qFzLeZ[u.yl()] = fileName;
+                        qFzLeZ[u.yn()] = title;
+                        qFzLeZ[u.yi()] = modifiedBy;
+                        qFzLeZ[u.yo()] = documentversion;
+                        qFzLeZ[u.yk()] = documentrelativerurl;
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.yp(), ex.Message);
+                }
+            }
+        }
+
+        /// <summary>
+        /// Fills the suffixed custom columns from the item's values. The conversions match the
+        /// column types chosen in AddCustomFieldColumns. This overload and the one below hold the
+        /// same logic for two item types.
+        /// </summary>
+        private void SetFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item)
+        {
+            DateTime dateTime = DateTime.MinValue;
+
+            if (this.ge || this.ZISES)
+            {
+                try
+                {
+                    if (this.XDP31 != null)
+                    {
+                        if (this.qFzLeZ == null)
+                        {
+                            this.qFzLeZ = this.XDP31.NewRow();
+                        }
+
+                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                        {
+                            if (field.q4CKF() && field.d6vDpZ() != u.xn())
+                            {
+                                if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                {
+                                    if (DateTime.TryParse(item.TqrxlZ()[field.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
+                                    {
+                                        // The date is parsed as UTC and moved back by the same
+                                        // minute offset as the file dates, then kept as date only.
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
+                                    }
+                                    else
+                                    {
+                                        // A date that does not parse is stored as
+                                        // DateTime.MinValue and not left empty.
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = DateTime.MinValue;
+                                    }
+                                }
+                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                {
+                                    // The value is parsed as double and then rounded to int.
+                                    // Convert.ToInt32 rounds halves to even, so 2.5 gives 2 and
+                                    // 3.5 gives 4. An empty value stores 0.
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = Convert.ToInt32(double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString()));
+                                    else
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
+                                }
+                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                {
+                                    // double.Parse uses the current culture. An empty value stores
+                                    // 0.0.
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    else
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0.0;
+                                }
+                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
+                                {
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                    {
+                                        // Only an exact match with u.vr() maps to u.xu(). Every
+                                        // other non-empty value maps to u.xv().
+                                        if (item.TqrxlZ()[field.d6vDpZ()].ToString() == u.vr())
+                                            this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xu();
+                                        else
+                                            this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xv();
+                                    }
+                                    else
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = "";
+                                }
+                                else
+                                    this.qFzLeZ[field.d6vDpZ() + u.xp()] = item.TqrxlZ()[field.d6vDpZ()].ToString();
+                            }
+                        }
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xz(), ex.Message);
+                }
+            }
+        }
+
+        /// <summary>
+        /// This overload matches the one above. Change both together so the row values stay the
+        /// same for either item type.
+        /// </summary>
+        private void SetFieldValues(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a item)
+        {
+            DateTime dateTime = DateTime.MinValue;
+
+            if (this.ge || this.ZISES)
+            {
+                try
+                {
+                    if (this.XDP31 != null)
+                    {
+                        if (this.qFzLeZ == null)
+                        {
+                            this.qFzLeZ = this.XDP31.NewRow();
+                        }
+
+                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
+                        {
+                            if (field.q4CKF() && field.d6vDpZ() != u.xn())
+                            {
+                                if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
+                                {
+                                    if (DateTime.TryParse(item.TqrxlZ()[field.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
+                                    {
+                                        // Same offset and date-only rule as the other overload.
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
+                                    }
+                                    else
+                                    {
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = DateTime.MinValue;
+                                    }
+                                }
+                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
+                                {
+                                    // Same rounding rule: the value is parsed as double, then
+                                    // rounded half to even into int.
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = Convert.ToInt32(double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString()));
+                                    else
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
+                                }
+                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
+                                {
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    else
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0.0;
+                                }
+                                else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
+                                {
+                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                    {
+                                        if (item.TqrxlZ()[field.d6vDpZ()].ToString() == u.vr())
+                                            this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xu();
+                                        else
+                                            this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xv();
+                                    }
+                                    else
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = "";
+                                }
+                                else
+                                    this.qFzLeZ[field.d6vDpZ() + u.xp()] = item.TqrxlZ()[field.d6vDpZ()].ToString();
+                            }
+                        }
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.xy(), ex.Message);
+                }
+            }
+        }
+    }
+}

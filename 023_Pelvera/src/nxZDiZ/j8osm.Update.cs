@@ -1,0 +1,1035 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Data;
+using System.Data.SqlClient;
+using Pelvera.Windows.Application.Logging;
+
+namespace nxZDiZ
+{
+	public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+	{
+		#region Member Functions
+
+		#region Functions
+
+		/// <summary>
+		/// Resolves a term path, creating whatever part of it is missing, and returns the details
+		/// of the created term. It returns null when the value is empty or every segment already
+		/// exists, because nothing then needs creating. A null value fails at Split, outside any
+		/// handler.
+		/// </summary>
+		internal Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails
+			X7xOGZ(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string lookuColumnValue)
+		{
+			Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails termDetails = null;
+			string errorMessage = string.Empty;
+
+			if (spWeb != null)
+			{
+				if (spWeb.CZrFY())
+				{
+					// Empty segments are dropped, so doubled or trailing separators do not produce
+					// blank term names.
+					string[] pathParts = lookuColumnValue.Split(new string[] { b.y.ajn() }, StringSplitOptions.RemoveEmptyEntries);
+					string remainingPath = string.Empty;
+					string currentPath = string.Empty;
+					// This is both the root that each prefix is searched under and the parent used
+					// if the very first segment is missing.
+					string termGuid = spWeb.KQ05a();
+					bool canContinue = true;//Condition to break the loop
+					bool hasInvalidChars = false;
+					int lcid = spWeb.xmaZdZ().__nc42249396cb3145d78cca72c();
+					try
+					{
+						// Any segment with one of these characters rejects the whole value before
+						// any term store lookup or creation.
+						for (int li = 0; li < pathParts.Length; li++)
+						{
+							string val = pathParts[li];
+							if (val.IndexOfAny(new char[] { '"', ';', '<', '>', '|' }) != -1)
+							{
+								hasInvalidChars = true;
+								canContinue = false;
+								break;
+							}
+						}
+					}
+					catch (Exception ex)
+					{
+						canContinue = false;
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ajo(), b.y.ajt(), b.y.ajq(), ex.Message);
+					}
+					if (hasInvalidChars == true)
+					{
+						// Callers get this specific exception, not the ApplicationException below,
+						// so they can report the offending value by itself.
+						throw new __n9571a7e38acef1757c493517.QqkTi(lookuColumnValue);
+
+					}
+					// This walks ever longer prefixes to find the deepest existing term. For parts
+					// A, B, C, where A and A+B exist but A+B+C does not, termGuid ends as the term
+					// for A+B and remainingPath is C alone.
+					for (int i = 0; i < pathParts.LongLength; i++)
+					{
+						try
+						{
+							if (canContinue == false) //If there is any error, no need to search for the term
+							{
+								break;
+							}
+							// The prefix is searched under the root from KQ05a(). lz builds the
+							// same prefix without a root.
+							currentPath = spWeb.KQ05a() + b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
+							Pelvera.DocKIT.AllList.Updating.DocKITListManagement14.TermDetails existingTerm = Sbt2FZ(spWeb, currentPath, lcid);
+							if (existingTerm == null)
+							{
+								// Everything from the first missing segment on is handed over for
+								// creation in one call, under the last term found.
+								remainingPath = string.Join(b.y.ajn(), pathParts, i, pathParts.Length - i);
+								break;
+							}
+							else
+							{
+								termGuid = existingTerm.TermGUID;
+							}
+						}
+						catch (Exception ex)
+						{
+
+							// A failed lookup stops the walk on the next pass and leaves
+							// errorMessage set, so the method throws at the end instead of
+							// creating terms under a partial parent.
+							canContinue = false;
+							errorMessage = b.y.ajr();
+							ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ajo(), b.y.ajt(), b.y.ajs(), ex.Message);
+						}
+					}
+					try
+					{
+						if (canContinue == true)//if there is not any error in the previous execution
+						{
+							if (String.IsNullOrEmpty(remainingPath) == false)
+							{
+								// new Guid throws FormatException if termGuid is not in GUID form.
+								// That message is then rethrown below as an ApplicationException.
+								termDetails = gt.rjzlR(spWeb.__ne076367b87d8001260849ec1().__n75d6f53eed260574c386292f(), spWeb.d6vDpZ(), new Guid(termGuid), remainingPath);
+							}
+						}
+					}
+					catch (Exception ex)
+					{
+						errorMessage = ex.Message;
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ajo(), b.y.ajt(), ex.Message);
+					}
+				}
+			}
+			// Errors caught above are only logged. Lookup and creation failures are raised here,
+			// after logging, so the caller sees one exception type.
+			if (!String.IsNullOrWhiteSpace(errorMessage))
+			{
+				throw new ApplicationException(errorMessage);
+			}
+			return termDetails;
+		}
+
+		/// <summary>
+		/// Same prefix walk as X7xOGZ, but it works through spWeb. It also carries the parent of
+		/// the last existing term, because the creation call needs both ids.
+		/// </summary>
+		internal static __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 lz(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string lookuColumnValue)
+		{
+			__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 termDetails = null;
+			string errorMessage = string.Empty;
+			if (spWeb != null)
+			{
+				if (spWeb.CZrFY())
+				{
+					string[] pathParts = lookuColumnValue.Split(new string[] { b.y.ajn() }, StringSplitOptions.RemoveEmptyEntries);
+					string remainingPath = string.Empty;
+					string currentPath = string.Empty;
+					// If the first segment is missing, creation starts from the empty GUID with an
+					// empty parent id.
+					string termGuid = Guid.Empty.ToString();
+					string parentTermGuid = string.Empty;
+					bool canContinue = true; //Condition to break the loop 
+					bool hasInvalidChars = false;
+					try
+					{
+						for (int li = 0; li < pathParts.Length; li++)
+						{
+							string val = pathParts[li];
+							if (val.IndexOfAny(new char[] { '"', ';', '<', '>', '|' }) != -1)
+							{
+								hasInvalidChars = true;
+								canContinue = false;
+								break;
+							}
+						}
+					}
+					catch (Exception ex)
+					{
+						canContinue = false;
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ajo(), b.y.ajp(), b.y.ajq(), ex.Message);
+					}
+					if (hasInvalidChars == true)
+					{
+						throw new __n9571a7e38acef1757c493517.QqkTi(lookuColumnValue);
+
+					}
+					for (int i = 0; i < pathParts.LongLength; i++)
+					{
+						try
+						{
+							if (canContinue == false) //If there is any error, no need to search for the term
+							{
+								break;
+							}
+							// This prefix starts with the separator and has no root, unlike
+							// X7xOGZ.
+							currentPath = b.y.ajn() + string.Join(b.y.ajn(), pathParts, 0, i + 1);
+							__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339.RfL7g.__n5f3b5821be42a3d88d882301 existingTerm = spWeb.SM2ZYZ(currentPath);
+							if (existingTerm == null)
+							{
+								remainingPath = string.Join(b.y.ajn(), pathParts, i, pathParts.Length - i);
+								break;
+							}
+							else
+							{
+								termGuid = existingTerm.__na5a7f92bde307a501b3db89f;
+								// The parent is updated together with termGuid, so the two always
+								// describe the same existing term.
+								parentTermGuid = existingTerm.GBuv3;
+							}
+						}
+						catch (Exception ex)
+						{
+							canContinue = false;
+							errorMessage = b.y.ajr();
+							ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ajo(), b.y.ajp(), b.y.ajs(), ex.Message);
+						}
+					}
+					try
+					{
+						if (canContinue == true) //if there is not any error in the previous execution
+						{
+							if (String.IsNullOrEmpty(remainingPath) == false)
+							{
+								termDetails = spWeb.__n6ab846e0b7b8c96c90bff851(termGuid, parentTermGuid, remainingPath);
+							}
+						}
+					}
+					catch (Exception ex)
+					{
+						errorMessage = ex.Message;
+						ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ajo(), b.y.ajp(), ex.Message);
+					}
+				}
+			}
+			if (!String.IsNullOrWhiteSpace(errorMessage))
+			{
+				throw new ApplicationException(errorMessage);
+			}
+			return termDetails;
+		}
+
+		/// <summary>
+		/// Builds one managed-metadata query condition for a single term value and returns an empty
+		/// string on any failure.
+		/// </summary>
+		private string
+			ma(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string termValue)
+		{
+			a.qrUBcZ condition = null;
+			a.d combinedCondition = null;
+			string query = string.Empty;
+			try
+			{
+
+
+				// Both refs are null here, so mb always takes its single-condition branch from
+				// this caller. No chain carries over between calls.
+				query = mb(spWeb, termValue, ref condition, ref combinedCondition);
+
+			}
+			catch (Exception ex)
+			{
+				query = string.Empty;
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.bbz(), ex.Message);
+			}
+			finally
+			{
+				// The refs are cleared so no condition survives past this call.
+				combinedCondition = null;
+				condition = null;
+			}
+			return query;
+		}
+
+		/// <summary>
+		/// Builds query text from one of three states: extend an existing combined condition,
+		/// combine a single earlier condition with a new one, or start a new single condition. The
+		/// refs are updated so a caller can chain further values.
+		/// </summary>
+		private string
+			mb(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 spWeb, string termValue, ref a.qrUBcZ condition, ref a.d combinedCondition)
+		{
+			string webUrl = spWeb.d6vDpZ();
+			string value = termValue;
+			string managedMetadataId = spWeb.__nb0abfb095c5eae6afe17cf63();
+			string direction = b.y.ajh();
+			string sourceType = b.y.aal();
+			string query = string.Empty;
+
+			try
+			{
+				// The existing chain is extended with the new value.
+				if (combinedCondition != null)
+				{
+					combinedCondition = mc(combinedCondition, direction, sourceType, webUrl, managedMetadataId, value);
+
+					query = b.y.ajk() + combinedCondition.C0xxtZ() + b.y.ajl();
+
+					// With no direction, the chain cannot be extended further, so both refs are
+					// reset and the next call starts a fresh condition.
+					if (string.IsNullOrEmpty(direction))
+					{
+						combinedCondition = null;
+						condition = null;
+					}
+				}
+
+				else if (combinedCondition == null && condition != null)
+				{
+					// A single earlier condition becomes the left side of a new combined one. The
+					// single condition stays in its ref.
+					combinedCondition = mc(condition, direction, sourceType, webUrl, managedMetadataId, value);
+
+					query = b.y.ajk() + combinedCondition.C0xxtZ() + b.y.ajl();
+				}
+				else
+				{
+					// If md matches no source type, condition is null. The next line then throws,
+					// and the catch returns an empty query.
+					condition = md(sourceType, webUrl, managedMetadataId, value);
+
+					query = b.y.ajk() + condition.C0xxtZ() + b.y.ajl();
+				}
+			}
+			catch (Exception ex)
+			{
+				query = string.Empty;
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.ajm(), ex.Message);
+			}
+			return query;
+		}
+
+		/// <summary>
+		/// Joins condition to a new leaf chosen by source type. Direction ajh joins with bz and aji
+		/// joins with xTt9XZ. Any other direction or source type returns null.
+		/// </summary>
+		private a.d
+			mc(a.qrUBcZ condition, string direction, string fileValueSourceType, string webUrl, string managedMetadataId, string value)
+		{
+			a.d result = null;
+			try
+			{
+				// Direction is compared case-insensitively here. The a.d overload below compares
+				// it with case.
+				if (string.Equals(direction, b.y.ajh(), StringComparison.InvariantCultureIgnoreCase))
+				{
+					if (string.Equals(fileValueSourceType, b.y.aal()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aan()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiw()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiy()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.az(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiz()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.ay(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aix()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.ax(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aja()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajb()))
+					{
+						// The ajb and ajc leaves take only the web URL. The term id and value are
+						// not used for them.
+						result = a.j.bz(condition, a.qrUBcZ.ba(webUrl));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajc()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.fR0Fw(webUrl));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajd()))
+					{
+						// Source types ajd, aje and ajf all produce the same bb leaf.
+						result = a.j.bz(condition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aje()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajf()))
+					{
+						result = a.j.bz(condition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+				}
+				else if (string.Equals(direction, b.y.aji(), StringComparison.InvariantCultureIgnoreCase))
+				{
+					if (string.Equals(fileValueSourceType, b.y.aal()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aan()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiw()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiy()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.az(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiz()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.ay(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aix()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.ax(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aja()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajb()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.ba(webUrl));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajc()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.fR0Fw(webUrl));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajd()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aje()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajf()))
+					{
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.ajj(), ex.Message);
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// Same mapping as the overload above, but it extends an already combined condition. Keep
+		/// the two mappings in step when adding a source type.
+		/// </summary>
+		private a.d
+			mc(a.d combinedCondition, string direction, string fileValueSourceType, string webUrl, string managedMetadataId, string value)
+		{
+			a.d result = null;
+			try
+			{
+				// This comparison is case-sensitive, unlike the overload above.
+				if (string.Equals(direction, b.y.ajh()))
+				{
+					if (string.Equals(fileValueSourceType, b.y.aal()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aan()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiw()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiy()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.az(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiz()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.ay(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aix()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.ax(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aja()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajb()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.ba(webUrl));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajc()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.fR0Fw(webUrl));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajd()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aje()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajf()))
+					{
+						result = a.j.bz(combinedCondition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+				}
+				else if (string.Equals(direction, b.y.aji()))
+				{
+					if (string.Equals(fileValueSourceType, b.y.aal()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aan()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiw()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiy()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.az(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aiz()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.ay(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aix()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.ax(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aja()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajb()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.ba(webUrl));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajc()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.fR0Fw(webUrl));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajd()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.aje()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+					else if (string.Equals(fileValueSourceType, b.y.ajf()))
+					{
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.bb(webUrl, managedMetadataId, value));
+					}
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.ajj(), ex.Message);
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// Creates the first leaf condition for a source type. It returns null for an unknown type
+		/// or when creation throws.
+		/// </summary>
+		private a.qrUBcZ
+			md(string fileValueSourceType, string webUrl, string managedMetadataId, string value)
+		{
+			a.qrUBcZ result = null;
+			try
+			{
+				if (string.Equals(fileValueSourceType, b.y.aal()))
+				{
+					result = a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.aiw()))
+				{
+					result = a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.aan()))
+				{
+					result = a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.aix()))
+				{
+					result = a.qrUBcZ.ax(webUrl, managedMetadataId, value);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.aiy()))
+				{
+					result = a.qrUBcZ.az(webUrl, managedMetadataId, value);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.aiz()))
+				{
+					result = a.qrUBcZ.ay(webUrl, managedMetadataId, value);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.aja()))
+				{
+					result = a.qrUBcZ.Qs5LUZ(webUrl, managedMetadataId, value);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.ajb()))
+				{
+					result = a.qrUBcZ.ba(webUrl);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.ajc()))
+				{
+					result = a.qrUBcZ.fR0Fw(webUrl);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.ajd()))
+				{
+					result = a.qrUBcZ.bb(webUrl, managedMetadataId, value);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.aje()))
+				{
+					result = a.qrUBcZ.bb(webUrl, managedMetadataId, value);
+				}
+				else if (string.Equals(fileValueSourceType, b.y.ajf()))
+				{
+					result = a.qrUBcZ.bb(webUrl, managedMetadataId, value);
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.ajg(), ex.Message);
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// Resets the per-file import state before the next file, so values from the previous file
+		/// do not leak into it.
+		/// </summary>
+		private void me()
+		{
+			hf = false;
+			hh = false;
+			hg = false;
+			hi = false;
+
+			ubryP = false;
+			hj = false;
+
+			hy = b.y.acc();
+			hz = b.y.acc();
+			LzuhVZ = "";
+
+			iq = "";
+			it = null;
+			gq = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
+			// Approval defaults to Pending and becomes Draft only when gr's check is true.
+			iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+
+			if (gr.__n1c5b1d8e326d96069b1abf1a())
+			{
+				iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;
+			}
+			iv = "";
+			itg8QZ = "";
+			jn = b.y.aiv();
+		}
+
+		/// <summary>
+		/// Loads dates, names and authors from the stored file. If the file check fails or reading
+		/// throws, the dates stay at DateTime.Now and the text fields stay empty.
+		/// </summary>
+		private void ZOFov(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b spFile)
+		{
+			y0wycZ = string.Empty;
+			ho = 0;
+			YU5yFZ = DateTime.Now;
+			hp = DateTime.Now;
+			BP2AZ = string.Empty;
+			PjDBl = string.Empty;
+			ig = string.Empty; ih = string.Empty; id = string.Empty;
+
+			try
+			{
+				if (spFile.__ncaf97de34d89f8a7e0b0c006())
+				{
+					ho = 0;
+					YU5yFZ = spFile.__n0fc594b1c5bd7c30c6eac959();
+					hp = spFile.__nd0fc033fe0615cbd05cb88c8();
+					ig = spFile.BYp5WZ();
+					// This is the text after the last dot: "report.final.docx" gives "docx". A
+					// name with no dot gives the whole name, because LastIndexOf returns -1.
+					y0wycZ = ig.Substring(ig.LastIndexOf('.') + 1, (ig.Length - (ig.LastIndexOf('.') + 1)));
+					ih = spFile.__na9ab47c819acd40444456dc7();
+					id = spFile.__n4c7869d08b6753c8fb8f4e0c();
+					BP2AZ = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(spFile.nQbPw());
+					PjDBl = __ne731725b715cfff53ae3cbb0.__n50b53c3f47d9ba6326c782b6.umsqI(spFile.__n8656618e6938e81df7f94dcc());
+				}
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ado(), b.y.aiu(), ex.Message);
+			}
+		}
+
+		/// <summary>
+		/// Returns at most one row, the first one, or null when no source applies or the source
+		/// table is empty.
+		/// </summary>
+		private System.Data.DataRow[] mf(string filePath)
+		{
+			DataRow[] rows = null;
+
+			try
+			{
+				if (ooBIY != null)
+				{
+					if (gn.IsBatchFileUsedAsLookupFile)
+					{
+						rows = new DataRow[] { gn.Lookup.bam.Rows[0] };
+					}
+				}
+				else if (ZLQ3L == b.y.Ћ())
+				{
+					if ((rNk5c != null) && (rNk5c.Rows.Count > 0))
+					{
+						rows = new DataRow[] { rNk5c.Rows[0] };
+					}
+				}
+
+			}
+			catch (Exception ex)
+			{
+				ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.za(), ex.Message, filePath);
+			}
+			return rows;
+		}
+
+		/// <summary>
+		/// Applies all metadata to one stored file in a fixed order: content type, lookups, dates,
+		/// authors, approval, managed metadata, then dependent lists. Each result is merged into
+		/// LzuhVZ, and ubryP records whether any step reported something.
+		/// </summary>
+		private void mg(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b spFile, string filePath)
+		{
+			DataRow[] rows = null;
+			string dependentListResult = string.Empty;
+			string managedMetadataResult = string.Empty;
+			string lookupResult = string.Empty;
+			rows = mf(filePath);
+
+			if (spFile.__ncaf97de34d89f8a7e0b0c006())
+			{
+				spFile.__nbcc0a91c7bd58cc4d081c7cc();
+			}
+
+			if (ZLQ3L == b.y.aec())
+			{
+				if (rows != null && rows.Length != 0)
+				{
+					hi = true;
+					it = rows[0];
+					// Only this mode passes the row to R18Bs before kp runs.
+					R18Bs(it);
+				}
+				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+				pjszUZ(spFile);
+			}
+
+			else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
+			{
+				if (rows != null && rows.Length != 0)
+				{
+					hi = true;
+					it = rows[0];
+				}
+				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+				pjszUZ(spFile);
+			}
+
+			// Delete actions skip all metadata updates. Only the file's properties are loaded
+			// above.
+			if (gz != ItemActionOptions.Delete && gz != ItemActionOptions.DeleteAll)
+			{
+				if (gn.__n092b58ae8835945738faf618() == b.y.Ћ())
+				{
+					Hd6Am(spFile, false);
+				}
+				else
+				{
+					// In the non-Ћ modes, every step below first copies its settings from hd into
+					// gn.Metadata and is skipped entirely when hd is null.
+					if (hd != null)
+					{
+						gn.Metadata.FileContentTypeOption = hd.MetadataSettings.FileContentTypeOption;
+						gn.Metadata.FileContentType = hd.MetadataSettings.FileContentType;
+						Hd6Am(spFile, false);
+					}
+				}
+
+				// Lookups run only when a source row was found.
+				if ((hi) && it != null)
+				{
+					lookupResult = PZzPXZ(spFile, it, out hh, false);
+					LzuhVZ = lf(LzuhVZ, lookupResult);
+					ubryP = ubryP || LzuhVZ != string.Empty;
+				}
+
+				if (ZLQ3L == b.y.Ћ())
+				{
+					mp(spFile);
+				}
+				else
+				{
+					if (hd != null)
+					{
+						gn.Metadata.ImportFileCreatedDate = hd.MetadataSettings.ImportFileCreatedDate;
+						gn.Metadata.FileCreatedDateOptions = hd.MetadataSettings.FileCreatedDateOptions;
+						gn.Metadata.FileCreatedDate = hd.MetadataSettings.FileCreatedDate;
+
+						gn.Metadata.ImportFileModifiedDate = hd.MetadataSettings.ImportFileModifiedDate;
+						gn.Metadata.FileModifiedDateOptions = hd.MetadataSettings.FileModifiedDateOptions;
+						gn.Metadata.FileModifiedDate = hd.MetadataSettings.FileModifiedDate;
+						mp(spFile);
+					}
+				}
+				if (ZLQ3L == b.y.Ћ())
+				{
+					mq(spFile);
+				}
+				else
+				{
+					if (hd != null)
+					{
+						gn.Metadata.ImportFileCreatedBy = hd.MetadataSettings.ImportFileCreatedBy;
+						gn.Metadata.FileCreatedByOptions = hd.MetadataSettings.FileCreatedByOptions;
+						gn.Metadata.FileCreatedBy = hd.MetadataSettings.FileCreatedBy;
+						gn.Metadata.ImportFileModifiedBy = hd.MetadataSettings.ImportFileModifiedBy;
+						gn.Metadata.FileModifiedByOptions = hd.MetadataSettings.FileModifiedByOptions;
+						gn.Metadata.FileModifiedBy = hd.MetadataSettings.FileModifiedBy;
+						mq(spFile);
+					}
+				}
+				// Approval state is cleared here so a value from the previous file cannot be taken
+				// as this file's result.
+				itg8QZ = "";
+				hn = false;
+				qsvqbZ = false;
+				if (ZLQ3L == b.y.Ћ())
+				{
+					itg8QZ = na(true, gr);
+				}
+				else
+				{
+					if (hd != null)
+					{
+						gn.Metadata.FileContentApprovalStatus = hd.MetadataSettings.FileContentApprovalStatus;
+						gn.Metadata.FileContentApprovalStatusColumnName = hd.MetadataSettings.FileContentApprovalStatusColumnName;
+						gn.Metadata.FileApproverCommentsOption = hd.MetadataSettings.FileApproverCommentsOption;
+						gn.Metadata.FileContentApprovalStatusComment = hd.MetadataSettings.FileContentApprovalStatusComment;
+						itg8QZ = na(true, gr);
+					}
+				}
+
+				// The status is resolved here when na returned nothing. On SharePoint Online with
+				// a mapping it is always resolved here, even when na returned text.
+				if (itg8QZ == "" || (spFile.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
+				{
+					switch (gn.Metadata.FileContentApprovalStatus)
+					{
+						case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft:
+							itg8QZ = "";
+							iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+							iv = "";
+							break;
+
+						case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.ColumnName:
+							// With no source row, the column option leaves the status and comment
+							// as they were.
+							if (rows != null && rows.Length != 0)
+							{
+								if (ooBIY.Columns.Contains(gn.Metadata.FileContentApprovalStatusColumnName))
+								{
+									itg8QZ = mv(rows[0][gn.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+								}
+								else
+								{
+									// A missing column produces a message instead of a status.
+									itg8QZ = b.y.aek() + gn.Metadata.FileContentApprovalStatusColumnName + b.y.ael();
+								}
+								iv = "";
+							}
+							break;
+
+						case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.AlternateOnly:
+						default:
+							itg8QZ = "";
+							iu = gn.Metadata.FileContentApprovalStatus;
+							iv = "";
+							break;
+					}
+
+					// Draft has no approver comment, so comments are resolved only for other
+					// statuses.
+					if (gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
+					{
+						switch (gn.Metadata.FileApproverCommentsOption)
+						{
+							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.Empty:
+								iv = "";
+								break;
+
+							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.ColumnName:
+								if (rows != null && rows.Length != 0)
+								{
+									if (ooBIY.Columns.Contains(gn.Metadata.FileContentApprovalStatusComment))
+									{
+										iv = rows[0][gn.Metadata.FileContentApprovalStatusComment].ToString();
+									}
+								}
+								break;
+
+							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.CustomText:
+							default:
+								iv = nb(gn.Metadata.FileContentApprovalStatusComment, true);
+								break;
+						}
+					}
+
+					// Non-empty text here means no usable status yet. The alternate status is
+					// tried next, unless it equals adz.
+					if (string.IsNullOrEmpty(itg8QZ) == false)
+					{
+						if (!string.Equals(hd.MetadataSettings.AlternateFileContentApprovalStatus, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
+						{
+							itg8QZ = mv(hd.MetadataSettings.AlternateFileContentApprovalStatus, false);
+							if (string.IsNullOrEmpty(itg8QZ))
+							{
+								// hn marks the text as final, so it is not wrapped again with the
+								// agw prefix below.
+								hn = true;
+								itg8QZ = b.y.aeo() + hd.MetadataSettings.AlternateFileContentApprovalStatus + b.y.air();
+							}
+						}
+						else
+						{
+							hn = true;
+							if (gr.__n1c5b1d8e326d96069b1abf1a())
+							{
+								itg8QZ = b.y.ais();
+							}
+							else
+							{
+								itg8QZ = b.y.ait();
+							}
+						}
+					}
+
+					// Only text that was not marked final by hn is wrapped with the agw prefix and
+					// flagged through qsvqbZ.
+					if (string.IsNullOrEmpty(itg8QZ) == false && hn == false)
+					{
+						itg8QZ = lf(b.y.agw(), itg8QZ);
+						qsvqbZ = true;
+					}
+
+					// Status and comment fields are written only when the library's check passes
+					// and the status is not Draft.
+					if (spFile.KsvQaZ().__n3bb7b983834f2523ff7a01f9() && gn.Metadata.FileContentApprovalStatus != Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft)
+					{
+						spFile.__n0dbb4f2970696647f5a04bd4(b.y.к(), iu.ToString());
+						spFile.__n0dbb4f2970696647f5a04bd4(b.y.в(), iv);
+					}
+
+				}
+				else
+				{
+					// When na's text is kept as it is, it is always wrapped and flagged.
+					qsvqbZ = true;
+					itg8QZ = lf(b.y.agw(), itg8QZ);
+				}
+
+				// Managed-metadata values are applied only when the mapping has at least one
+				// column of that type.
+				bool bolManagedMetadataValueMappings = false;
+				if (hd != null)
+				{
+					foreach (Pelvera.DocKIT.Controls.MappingColumns j in hd.ColumnMapping.Columns)
+					{
+						if (string.Equals(j.type, b.y.agz(), StringComparison.InvariantCultureIgnoreCase))
+						{
+							bolManagedMetadataValueMappings = true;
+							break;
+						}
+					}
+				}
+				if (bolManagedMetadataValueMappings == true)
+				{
+					managedMetadataResult = B0GnYZ(spFile, it, out hh, false);
+					LzuhVZ = lf(LzuhVZ, managedMetadataResult);
+					ubryP = ubryP || LzuhVZ != string.Empty;
+				}
+				{
+					bool bolManagedDependentListValueMappings = false;
+					if (hd != null)
+					{
+						foreach (Pelvera.DocKIT.Controls.MappingColumns j in hd.ColumnMapping.Columns)
+						{
+							if (string.Equals(j.type, b.y.aha(), StringComparison.InvariantCultureIgnoreCase))
+							{
+								bolManagedDependentListValueMappings = true;
+								break;
+							}
+						}
+					}
+					// Dependent-list values also need a source row, unlike the managed-metadata
+					// step above.
+					if (bolManagedDependentListValueMappings && hi && it != null)
+					{
+						dependentListResult = mo(spFile, it, out hh, false);
+						LzuhVZ = lf(LzuhVZ, dependentListResult);
+						ubryP = ubryP || LzuhVZ != string.Empty;
+					}
+				}
+			}
+			rows = null;
+		}
+		#endregion
+
+		#endregion
+	}
+}

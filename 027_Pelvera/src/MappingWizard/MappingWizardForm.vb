@@ -1,0 +1,6 @@
+Namespace MappingWizard
+Partial Class MappingWizardForm
+    Implements MappingWizardContracts.IMappingGrids, MappingWizardContracts.IPermissionMapping, MappingWizardContracts.IApprovalMappingView, MappingWizardContracts.IColumnMappingHost
+
+End Class
+End Namespace

@@ -1,0 +1,117 @@
+Namespace Pelvera.Dockit.UIManagement
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class AddUsersDialog
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.TitleLabel = New System.Windows.Forms.Label()
+        Me.txtdestination = New System.Windows.Forms.TextBox()
+        Me.btnOk = New System.Windows.Forms.Button()
+        Me.Panel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Panel1
+        '
+        Me.Panel1.Controls.Add(Me.Label6)
+        Me.Panel1.Controls.Add(Me.TitleLabel)
+        Me.Panel1.Location = New System.Drawing.Point(-1, 1)
+        Me.Panel1.Name = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.mx
+        Me.Panel1.Size = New System.Drawing.Size(355, 38)
+        Me.Panel1.TabIndex = 1
+        '
+        'Label6
+        '
+        Me.Label6.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label6.AutoSize = True
+        Me.Label6.Font = New System.Drawing.Font(Global.Pelvera.Dockit.UIManagement.Dialogs.bo.Έ, 6.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label6.Location = New System.Drawing.Point(11, 24)
+        Me.Label6.Name = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.pp
+        Me.Label6.Size = New System.Drawing.Size(259, 11)
+        Me.Label6.TabIndex = 8
+        Me.Label6.Text = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.pq
+        '
+        'TitleLabel
+        '
+        Me.TitleLabel.AutoSize = True
+        Me.TitleLabel.Location = New System.Drawing.Point(10, 4)
+        Me.TitleLabel.Name = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.ў
+        Me.TitleLabel.Size = New System.Drawing.Size(270, 13)
+        Me.TitleLabel.TabIndex = 1
+        Me.TitleLabel.Text = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.pr
+        '
+        'txtdestination
+        '
+        Me.txtdestination.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.txtdestination.Location = New System.Drawing.Point(7, 42)
+        Me.txtdestination.MaxLength = 2147483647
+        Me.txtdestination.Multiline = True
+        Me.txtdestination.Name = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.ps
+        Me.txtdestination.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.txtdestination.Size = New System.Drawing.Size(335, 204)
+        Me.txtdestination.TabIndex = 1
+        Me.txtdestination.WordWrap = False
+        '
+        'btnOk
+        '
+        Me.btnOk.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnOk.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.btnOk.Location = New System.Drawing.Point(268, 251)
+        Me.btnOk.Name = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.pt
+        Me.btnOk.Size = New System.Drawing.Size(75, 23)
+        Me.btnOk.TabIndex = 2
+        Me.btnOk.Text = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.ќ
+        Me.btnOk.UseVisualStyleBackColor = True
+        '
+        'AddUsersDialog
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(354, 279)
+        Me.Controls.Add(Me.btnOk)
+        Me.Controls.Add(Me.txtdestination)
+        Me.Controls.Add(Me.Panel1)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(370, 317)
+        Me.Name = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.pu
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Hide
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.pv
+        Me.Panel1.ResumeLayout(False)
+        Me.Panel1.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents TitleLabel As System.Windows.Forms.Label
+    Friend WithEvents txtdestination As System.Windows.Forms.TextBox
+    Friend WithEvents btnOk As System.Windows.Forms.Button
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+End Class
+End Namespace

@@ -1,0 +1,206 @@
+Imports Pelvera.Windows.Application.UI
+Imports Pelvera.Dockit.Importing.Model
+Imports Pelvera.SharePoint.Remoting.SharePointOnline
+Imports Pelvera.Dockit.UIManagement.Wizard.Pages
+Imports Pelvera.Dockit.UIManagement.Dialogs
+
+Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
+    ''' <summary>
+    ''' Wizard for importing the files listed in a metadata file into a OneDrive library.
+    ''' Incremental migration drops the file options step.
+    ''' </summary>
+    Public Class OneDriveMetadataFileNavigator
+        Inherits NavigatorBase
+        Implements IFilesystemImporttoLibrary, ITaskcontext
+
+        Dim _taskSettings As TaskSettings
+
+        '''<summary>
+        ''' Start a new wizard
+        ''' </summary>
+        Sub New(ByVal containerPanel As Panel, ByVal settings As TaskSettings)
+            MyBase.New(containerPanel)
+            Me.IsWelcomeViewAttached = False
+            Me._taskSettings = settings
+        End Sub
+
+        Public Property Tasksettings As TaskSettings Implements IFilesystemImporttoLibrary.Tasksettings, ITaskcontext.Tasksettings
+            Get
+                Return _taskSettings
+            End Get
+            Set(ByVal value As TaskSettings)
+                _taskSettings = value
+            End Set
+        End Property
+
+        Public Property FieldsList As Dictionary(Of String, AllListColumn)
+
+        ''' <summary>
+        ''' This is the same toggle Validate applies. AddStep and RemoveStep skip work when the list
+        ''' is already in the wanted state, so repeat calls are harmless.
+        ''' </summary>
+        Public Sub DoIncrementAction()
+            If _taskSettings.IncrementalMigrationDetails.PerformIncrementalMigration Then
+                RemoveStep(dialogs.StepCustomizeListDescriptor)
+
+            Else
+                AddStep(dialogs.StepOneDrive, dialogs.StepCustomizeListDescriptor)
+
+            End If
+
+        End Sub
+
+        Protected Overrides Sub Initialize()
+            'registering the views to be visible to the end user.
+            'The Order Added thorugh the ViewNames becomes the order that would be followed while executing the wizard.
+            ViewNames.AddLast(dialogs.StepSharePointOnlineMetaDdataWebFileOrFolderSelection)
+            ViewNames.AddLast(dialogs.StepLoadingMapping)
+            ViewNames.AddLast(dialogs.StepColumnMapping)
+            ViewNames.AddLast(dialogs.StepOneDrive)
+
+            ' Registered right after StepOneDrive, which is the anchor AddStep uses when it puts
+            ' this step back.
+            ViewNames.AddLast(dialogs.StepCustomizeListDescriptor)
+            ViewNames.AddLast(dialogs.StepSettings)
+
+
+        End Sub
+
+        ''' <summary>
+        ''' The step list is adjusted before MyBase.Validate, so the base sees the list for the
+        ''' current incremental setting.
+        ''' </summary>
+        Protected Overrides Sub Validate()
+            If _taskSettings.IncrementalMigrationDetails.PerformIncrementalMigration Then
+                RemoveStep(dialogs.StepCustomizeListDescriptor)
+
+            Else
+                AddStep(dialogs.StepOneDrive, dialogs.StepCustomizeListDescriptor)
+
+            End If
+            MyBase.Validate()
+        End Sub
+
+        ''' <summary>
+        ''' A name with no Case here returns Nothing.
+        ''' </summary>
+        Protected Overrides Function CreateFormView(ByVal viewName As String) As Pelvera.Windows.Application.UI.FormView
+            Dim view As FormView = Nothing
+
+            Select Case viewName
+
+                Case dialogs.StepSharePointOnlineMetaDdataWebFileOrFolderSelection
+                    view = New BatchFilePage(False, dialogs.StepBatchFiledescription_SharePoint, viewName, _taskSettings)
+                    view.Title = dialogs.StepBatchFileTitle_SharePoint
+                    view.Description = dialogs.StepBatchFiledescription_SharePoint
+                Case dialogs.StepLoadingMapping
+                    view = New MappingLoadPage(viewName, _taskSettings)
+
+                Case dialogs.StepColumnMapping
+                    view = New ColumnMappingPage(viewName, _taskSettings)
+                    view.Title = dialogs.StepColumnMapping
+                    view.Description = dialogs.descripcolumnmapp
+
+                Case dialogs.StepRules
+                    view = New RulesPage(viewName, _taskSettings)
+
+
+                Case dialogs.StepOneDrive
+                    view = New MappingPage(viewName, _taskSettings, False)
+
+                Case dialogs.StepCustomizeListDescriptor
+                    view = New FileOptionsPage(viewName, _taskSettings)
+
+
+                Case dialogs.StepSettings
+                    view = New TaskSettingsPage(viewName, _taskSettings)
+
+            End Select
+
+            Return view
+        End Function
+
+        Protected Overrides Sub OnBeforeDeactiviate()
+            Try
+                ' Runs only when the page being left was changed. Leaving file selection marks the
+                ' re-added file options view as not loaded, along with the mapping load and
+                ' settings steps.
+                If Me.IsDirty Then
+                    Select Case CurrentView.ViewName
+                        Case dialogs.StepSharePointOnlineMetaDdataWebFileOrFolderSelection
+                            If _taskSettings.IncrementalMigrationDetails.PerformIncrementalMigration Then
+                                RemoveStep(dialogs.StepCustomizeListDescriptor)
+                            Else
+                                AddStep(dialogs.StepOneDrive, dialogs.StepCustomizeListDescriptor)
+                                SetStepLoadState(dialogs.StepCustomizeListDescriptor, False)
+                            End If
+
+                            SetStepLoadState(dialogs.StepLoadingMapping, False)
+                            SetStepLoadState(dialogs.StepSettings, False)
+                            Exit Select
+                        Case dialogs.StepLoadingMapping
+                            SetStepLoadState(dialogs.StepSettings, False)
+                            SetStepLoadState(dialogs.StepColumnMapping, False)
+
+                            Exit Select
+
+                    End Select
+                End If
+            Catch ex As Exception
+                'supress the Exception
+            Finally
+
+                ' Even after a swallowed exception, the dirty flag is cleared and base
+                ' deactivation still runs.
+                Me.IsDirty = False
+                MyBase.OnBeforeDeactiviate()
+            End Try
+        End Sub
+        ''' <summary>
+        ''' A view is in ViewContainer only once it has been built, so a step not yet built is
+        ''' skipped.
+        ''' </summary>
+        Private Sub SetStepLoadState(ByVal stepName As String, ByVal state As Boolean)
+            If ViewContainer.ContainsKey(stepName) Then
+                CType(ViewContainer(stepName), FormView).IsLoaded = state
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Does nothing if newStepName is already listed, which prevents duplicates. Also does
+        ''' nothing if stepName is not in the list.
+        ''' </summary>
+        Private Sub AddStep(ByVal stepName As String, ByVal newStepName As String)
+            If Not ViewNames.Contains(newStepName) Then
+                Dim ln As LinkedListNode(Of String) = ViewNames.Find(stepName)
+                If ln IsNot Nothing Then
+                    ViewNames.AddAfter(ln, newStepName)
+                End If
+            End If
+
+        End Sub
+
+        ''' <summary>
+        ''' Removes the name from the order and disposes any built view, so re-adding the step later
+        ''' needs a fresh view.
+        ''' </summary>
+        Private Sub RemoveStep(ByVal stepName As String)
+            If ViewNames.Contains(stepName) Then
+                ViewNames.Remove(stepName)
+
+            End If
+            If ViewContainer.ContainsKey(stepName) Then
+                Dim vwelement As FormView = CType(ViewContainer(stepName), FormView)
+                ' The view is taken out of the container before Dispose, so the container never
+                ' holds a disposed view.
+                ViewContainer.Remove(stepName)
+                vwelement.Dispose()
+            End If
+
+        End Sub
+
+    End Class
+
+
+   
+End Namespace

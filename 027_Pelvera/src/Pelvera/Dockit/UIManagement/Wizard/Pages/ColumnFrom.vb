@@ -1,0 +1,13 @@
+Namespace Pelvera.DocKIT.UIManagement.Wizard.Pages
+''' <summary>
+''' Members are numbered from 0 in order, so an unset ColumnFrom means SPDefault.
+''' </summary>
+Public Enum ColumnFrom
+    SPDefault 'SharePoint Defaults
+    MetadataFile 'Metadata file 
+    FileProperties 'File Properties 
+    UseFunction ' User function
+    Specific
+    CustomProperties
+End Enum
+End Namespace

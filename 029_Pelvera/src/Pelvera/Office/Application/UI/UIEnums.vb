@@ -1,0 +1,27 @@
+Namespace Pelvera.Office.Application.UI
+    ''' <summary>
+    ''' Denotes the process that is started using the Process.Start function.
+    ''' </summary>
+    Public Enum ProcessStartThreadUsage
+        ''' <summary>
+        ''' Each call to the Process.Start method should create a new thread.
+        ''' </summary>
+        CreateNewThreadEverytime = 0
+        ''' <summary>
+        ''' Each call to the Process.Start method should reuse an existing thread.
+        ''' </summary>
+        ReuseExistingThreadAlways = 1
+    End Enum
+
+    ''' <summary>
+    ''' Values are set explicitly from 0 to 3, so renumbering changes the meaning of any value
+    ''' already held as an integer.
+    ''' </summary>
+    Public Enum MacroFieldParenthesis
+        DollarAndParenthesis = 0
+        AngleParenthesis = 1
+        SquareBrackets = 2
+        FlowerBraces = 3
+    End Enum
+
+End Namespace

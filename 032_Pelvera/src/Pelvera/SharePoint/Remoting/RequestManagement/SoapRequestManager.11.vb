@@ -1,0 +1,316 @@
+Imports System.Threading
+Imports System.Xml
+Imports Pelvera.SharePoint.Remoting.EnterpriseSearchManagement
+Imports Pelvera.SharePoint.Remoting.Search
+Imports Pelvera.Windows.Application.Logging
+
+Namespace Pelvera.SharePoint.Remoting.RequestManagement
+    Partial Public Class SoapRequestManager
+
+        Partial Private Class p
+
+            Private EpQHT As ISearchCollectRequest
+            Private adx As HttpRequestManager
+            Private OdhI7Z As QueryService
+            Private aee As XmlNodeList
+            Private zheMJZ As XmlNode
+            Private mgR0fZ As Long
+            Private aeh As Long
+            Private vedGhZ As Long
+            Private aei As AutoResetEvent
+            Private d3LyT As Integer
+            Private ctTJP As XmlDocument
+            Private aej As XmlNodeList
+            Private aek As Dictionary(Of String, String)
+            Private ael As Integer
+
+#Region "Enterprise Search Management Sub Routine"
+            ''' <summary>
+            ''' Search Query result event.
+            ''' </summary>
+            Private Sub aeq(ByVal sender As Object, ByVal e As QueryCompletedEventArgs)
+                ' Every branch either hands the result to aer, which then decides when to set aei,
+                ' or sets aei itself. A thread waiting on aei is therefore released on cancel,
+                ' error, empty result or exception. Cancelled and Error are tested before Result
+                ' is read.
+                Try
+                    If e.Cancelled Then
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", "Operation has been cancelled by the user")
+                        Me.aei.Set()
+                    ElseIf Not (e.Error Is Nothing) Then
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", "Error result returned", e.Error.Message)
+                        If Not e.Error.InnerException Is Nothing Then
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", e.Error.InnerException.Message)
+                        End If
+                        Me.aei.Set()
+                    Else
+                        If (Not e.Result Is Nothing) Then
+                            Me.aer(e.Result)
+                        Else
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", "No error, but no result returned")
+                            Me.aei.Set()
+                        End If
+                    End If
+                Catch ex As Exception
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", ex.Message)
+                    Me.aei.Set()
+                End Try
+            End Sub
+            ''' <summary>
+            ''' Standard Search Query result event.
+            ''' </summary>
+            Private Sub cujuw(ByVal sender As Object, ByVal e As Pelvera.SharePoint.Remoting.StandardSearchManagement.QueryCompletedEventArgs)
+                ' Same rules as aeq, but for the standard search service. A non-null result goes
+                ' to sUPgeZ instead.
+                Try
+                    If e.Cancelled Then
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", "Operation has been cancelled by the user")
+                        Me.aei.Set()
+                    ElseIf Not (e.Error Is Nothing) Then
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", "Error result returned", e.Error.Message)
+                        If Not e.Error.InnerException Is Nothing Then
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", e.Error.InnerException.Message)
+                        End If
+                        Me.aei.Set()
+                    Else
+                        If (Not e.Result Is Nothing) Then
+                            Me.sUPgeZ(e.Result)
+                        Else
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", "No error, but no result returned")
+                            Me.aei.Set()
+                        End If
+                    End If
+                Catch ex As Exception
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "CollectStandardSearchResultCompleted", ex.Message)
+                    Me.aei.Set()
+                End Try
+            End Sub
+            ''' <summary>
+            ''' Process query result.
+            ''' </summary>
+            Private Sub aer(ByVal result As String)
+                Try
+                    ' d3LyT counts retries. A timeout or COM exception text retries while d3LyT is
+                    ' 0 to 5, so there are at most six 10-second waits in a row. At 6 these texts
+                    ' fall through to the d3LyT > 5 branch below. The thread running the
+                    ' completion callback blocks during each Sleep.
+                    If result.Contains("System.ServiceProcess.TimeoutException") And Me.d3LyT <= 5 Then
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
+                        Threading.Thread.Sleep(10000)
+                        Me.d3LyT += 1
+                        Me.aeo()
+                    ElseIf result.Contains("System.Runtime.InteropServices.COMException") And Me.d3LyT <= 5 Then
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
+                        Threading.Thread.Sleep(10000)
+                        Me.d3LyT += 1
+                        Me.aeo()
+                    ElseIf result.Contains("Microsoft.Office.Server.Search.Query.InvalidPropertyException") Then
+                        Me.EpQHT.SearchQuery.ErrorMessage = ("Property doesn't exist or is used in a manner inconsistent with schema settings.")
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
+                    ElseIf result.Contains("ERROR_NO_RESULTS_FOUND") Then
+                        Me.aei.Set()
+                        Return
+                    ElseIf result.Contains("ERROR_NO_RESPONSE") Then
+                        ' The declaration is prepended because the response string is loaded as a
+                        ' whole document. If result is not well-formed XML, LoadXml throws and the
+                        ' outer Catch sets aei.
+                        Me.ctTJP = New XmlDocument
+                        Me.ctTJP.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
+                        Dim errorNodes As XmlNodeList = Me.ctTJP.GetElementsByTagName("DebugErrorMessage")
+                        If errorNodes.Count > 0 Then
+                            Me.EpQHT.SearchQuery.ErrorMessage = (errorNodes(0).InnerText)
+                        End If
+                        Me.aei.Set()
+                        Return
+                    ElseIf result.Contains("ERROR_BAD_QUERY") Then
+                        Me.aei.Set()
+                        Return
+                    ElseIf Me.d3LyT > 5 Then
+                        Me.d3LyT = 0
+                        Threading.Thread.Sleep(120000)
+
+                        ' aeq is detached from OdhI7Z before aem runs.
+                        RemoveHandler Me.OdhI7Z.QueryCompleted, AddressOf Me.aeq
+                        Me.vedGhZ += 100
+
+                        Me.ael += 1
+                        If Me.ael < 5 Then
+                            Me.aem(Me.EpQHT)
+                            Return
+                        ElseIf Me.ael > 5 Then
+                            Me.aei.Set()
+                            Return
+                        End If
+
+                    Else
+                        ' Any other answer resets the retry count, so the parse step below runs.
+                        Me.d3LyT = 0
+                    End If
+                    If Me.d3LyT = 0 Then
+
+                        Try
+                            Me.ctTJP = New XmlDocument
+                            ' If LoadXml throws, aej and aee keep whatever they held from an
+                            ' earlier call, and the hit loop below runs on that list.
+                            Me.ctTJP.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
+                            Me.aej = Me.ctTJP.GetElementsByTagName("Properties")
+                            Me.aee = Me.ctTJP.GetElementsByTagName("TotalAvailable")
+                            Me.mgR0fZ = 0
+                            Me.EpQHT.SearchQuery.Count = CStr(0)
+                            If Not (Me.aee Is Nothing) Then
+                                ' Each TotalAvailable node overwrites the count, so the last
+                                ' numeric one wins. A non-numeric node is logged and leaves the
+                                ' earlier value; for example, "120" then "abc" gives 120.
+                                For Each Me.zheMJZ In Me.aee
+                                    Try
+                                        Me.mgR0fZ = CLng(Me.zheMJZ.InnerText)
+                                        Me.EpQHT.SearchQuery.Count = CStr(Me.mgR0fZ)
+                                    Catch ex As Exception
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Processing count node list", ex.Message)
+                                    End Try
+                                Next
+                            End If
+                        Catch ex As Exception
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Load search results into xml document", ex.Message)
+                        End Try
+
+                        If Not (Me.aej Is Nothing) Then
+                            For index As Integer = 0 To Me.aej.Count - 1
+
+                                Dim title As String = String.Empty
+                                Dim path As String = String.Empty
+                                Dim contentClass As String = String.Empty
+                                Dim createdDate As Date = Date.MinValue
+                                Dim modifiedDate As Date = Date.MinValue
+                                Try
+                                    Dim propertiesElement As XmlElement = CType(Me.aej.Item(index), XmlElement)
+                                    If Not (propertiesElement Is Nothing) Then
+                                        ' Each property node is read as a name in child 0 and a
+                                        ' value in child 2. Names are uppercased so the lookups
+                                        ' below match any case. A node with fewer than three
+                                        ' children gives Nothing from Item and throws, and a
+                                        ' repeated name throws in Add. Both are logged and
+                                        ' skipped, so the first value of a name is kept.
+                                        For Each propertyNode As XmlNode In propertiesElement
+                                            Try
+                                                Me.aek.Add(propertyNode.ChildNodes.Item(0).InnerText.ToUpper, propertyNode.ChildNodes.Item(2).InnerText)
+                                            Catch ex As Exception
+                                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Loading search results into dictionary", ex.Message)
+                                            End Try
+                                        Next
+                                    End If
+
+                                    If (Me.aek.ContainsKey("TITLE")) Then
+                                        If Not (String.IsNullOrEmpty(Me.aek.Item("TITLE"))) Then
+                                            title = Me.aek.Item("TITLE")
+                                        End If
+                                    End If
+
+                                    If (Me.aek.ContainsKey("PATH")) Then
+                                        If Not (String.IsNullOrEmpty(Me.aek.Item("PATH"))) Then
+                                            path = Me.aek.Item("PATH")
+                                        End If
+                                    End If
+
+                                    If (Me.aek.ContainsKey("CONTENTCLASS")) Then
+                                        If Not (String.IsNullOrEmpty(Me.aek.Item("CONTENTCLASS"))) Then
+                                            contentClass = Me.aek.Item("CONTENTCLASS")
+                                        End If
+                                    End If
+
+                                    If (Me.aek.ContainsKey("CREATED")) Then
+                                        If Not (String.IsNullOrEmpty(Me.aek.Item("CREATED"))) Then
+                                            Dim createdValue As String = Me.aek.Item("CREATED")
+                                            Try
+                                                ' Only the text before the first space is kept, so a
+                                                ' value holding several space-separated dates uses
+                                                ' the first one. A date followed by a space and a
+                                                ' time also loses the time.
+                                                Dim parts As String() = createdValue.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                                                If parts.Length > 0 Then createdValue = parts(0)
+                                            Catch ex As Exception
+                                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Handling multiple create date values", createdValue, ex.Message)
+                                            End Try
+                                            Try
+                                                ' Convert.ToDateTime parses with the current
+                                                ' culture. A failure leaves Date.MinValue, as does a
+                                                ' missing or empty value.
+                                                createdDate = Convert.ToDateTime(createdValue)
+                                            Catch ex As Exception
+                                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Parsing created date", createdValue, ex.Message)
+                                            End Try
+                                        End If
+                                    End If
+
+                                    If (Me.aek.ContainsKey("LASTMODIFIEDTIME")) Then
+                                        If Not (String.IsNullOrEmpty(Me.aek.Item("LASTMODIFIEDTIME"))) Then
+                                            Dim modifiedValue As String = Me.aek.Item("LASTMODIFIEDTIME")
+                                            Try
+                                                Dim parts As String() = modifiedValue.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                                                If parts.Length > 0 Then modifiedValue = parts(0)
+                                            Catch ex As Exception
+                                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Handling multiple modified date values", modifiedValue, ex.Message)
+                                            End Try
+                                            Try
+                                                modifiedDate = Convert.ToDateTime(modifiedValue)
+                                            Catch ex As Exception
+                                                ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Parsing modified date", modifiedValue, ex.Message)
+                                            End Try
+                                        End If
+                                    End If
+
+                                    Dim searchResult As New SearchRequestResult(path, title, createdDate, modifiedDate, contentClass)
+                                    ' For item paths carrying "?ID=", the list address is cut at
+                                    ' the last slash; for example,
+                                    ' "a/Lists/Tasks/DispForm.aspx?ID=7" gives "a/Lists/Tasks". A
+                                    ' path with no slash makes Substring throw, and the hit is
+                                    ' logged and not collected.
+                                    If path.Contains("?ID=") Then
+                                        searchResult.ListUrl = path.Substring(0, path.LastIndexOf("/"))
+                                    End If
+                                    ' Every hit carries the total hit count, not its own position.
+                                    searchResult.ItemCount = Me.mgR0fZ
+                                    ''Fire collect event
+                                    Me.EpQHT.OnCollect(searchResult)
+
+                                Catch ex As Exception
+                                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Processing search responses", ex.Message)
+                                Finally
+                                    ' aek is shared across hits, so clearing it here keeps one
+                                    ' hit's properties out of the next, even when processing
+                                    ' failed.
+                                    Me.aek.Clear()
+                                End Try
+
+                                ' This is checked after each hit. Cancelling stops further hits
+                                ' but still reaches the aei.Set below.
+                                If Me.adx.CancelRequested Then
+                                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Engine execution terminated due to user cancellation")
+                                    Exit For
+                                End If
+                            Next
+                        End If
+
+                        Me.aei.Set()
+
+                    Else
+                        ' On the retry paths aei is not set. aeh changes only when the retry count
+                        ' reaches 3 (to 10) or 5 (to 5).
+                        If Me.d3LyT = 3 Then
+                            Me.aeh = 10
+                        ElseIf Me.d3LyT = 5 Then
+                            Me.aeh = 5
+                        End If
+                    End If
+                Catch ex As Exception
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchItemCollector", "ProcessEnterpriseSearchResult", ex.Message)
+                    Me.aei.Set()
+                End Try
+            End Sub
+#End Region
+
+        End Class
+
+    End Class
+
+End Namespace

@@ -1,0 +1,488 @@
+Imports System.Xml
+Imports System.Threading
+Imports System.Text
+Imports System.Web.Services.Protocols
+Imports Pelvera.Windows.Application.Logging
+
+Namespace Pelvera.SharePoint.Remoting.RequestManagement
+    Partial Public Class SoapRequestManager
+#Region "ListItemCollector"
+        Partial Private Class ListItemCollector
+            Implements IDisposable
+            ''' <summary>
+            ''' When acf is set, this collector may take over its field map (adv), lookup list (adu)
+            ''' and field batches (dc5GX) instead of reading the list schema itself.
+            ''' </summary>
+            Private acf As SoapRequestManager.n
+
+            Private EpQHT As IListItemCollectRequest
+            Private acg As HttpRequestManager
+            Private ach As ListManagement.Lists
+            Private aci As ViewManagement.Views
+
+            Private ack As XmlDocument
+            Private ctTJP As XmlDocument
+            Private acl As XmlDocument
+            Private F6Jg9 As Object
+
+            Private acm As XmlElement
+            Private acn As XmlElement
+            Private aco As XmlElement
+            Private acp As XmlElement
+            Private acq As XmlElement
+            Private acr As XmlElement
+            Private acs As XmlNode
+            Private act As Integer
+            Private T5A7QZ As Integer
+            Private acu As DataSet
+            Private acv As DataTable
+            Private XvBOXZ As DataTable
+            Private JojzH As DataRow
+            ''' <summary>
+            ''' Maps each matched field's internal name to its field type. Hashtable.Add throws on a
+            ''' name that is already present.
+            ''' </summary>
+            Friend acx As Hashtable
+            Private acy As String
+            Private acz As String
+            Private ada As String
+            Private adb As Integer
+            Private adc As Integer
+            Private ade As Integer
+            ''' <summary>
+            ''' Internal names of matched fields that are lookups or whose type
+            ''' HttpRequestManager.iv accepts. These are the fields that get split into batches.
+            ''' </summary>
+            Friend adf As List(Of String)
+            ''' <summary>
+            ''' For Self lookups, maps the lookup's internal name to its FieldRef, so both are
+            ''' always put in the same batch.
+            ''' </summary>
+            Friend adg As Dictionary(Of String, String)
+            ''' <summary>
+            ''' One ViewFields inner XML string per request. SendCollectListItemRequest sends entry
+            ''' adh.
+            ''' </summary>
+            Friend dc5GX As List(Of String)
+
+            ''' <summary>
+            ''' adh is the index of the next batch to send. adi holds the batch count.
+            ''' </summary>
+            Private adh As Integer
+            Private adi As Integer
+            Private k1YOL As Integer
+
+            Private adj As Integer
+            Private adk As String
+            Private adl As String
+
+            Private adm As Boolean
+            Private P2NHrZ As DateTime
+
+            ''' <summary>
+            ''' Builds the query, query options and view fields, reads the list schema, splits the
+            ''' fields into batches and sends the first batch. Failures are logged and rethrown as
+            ''' RemotingException after a pause.
+            ''' </summary>
+            Private Sub CollectListItem(ByVal request As IListItemCollectRequest, Optional ByVal flag As Boolean = True)
+                Dim rowLookupFieldRef As String
+                Dim schemaLookupFieldRef As String
+                Dim collectState As New bl
+                collectState.csj = request
+                collectState.csk = Me
+                Dim reuseParentSchema As Boolean
+                reuseParentSchema = False
+                Me.ack = New XmlDocument
+                Me.acm = ack.CreateElement("QueryOptions")
+                Me.ctTJP = New XmlDocument
+                Me.acl = New XmlDocument
+                Me.acl.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & "<ResultItems/>")
+                Me.acn = Me.acl.CreateElement("ResultItems")
+                P2NHrZ = DateTime.Now
+                acy = collectState.csj.RelativeUrl
+                collectState.csj.OnPrepareCollect()
+                Try
+                    Me.aco = ack.CreateElement("Query")
+                    ' Default query content. It stays in place when no ViewQuery is given.
+                    aco.InnerXml = "all"
+                    adl = ""
+                    Me.acp = Nothing
+                    If collectState.csj.ViewQuery IsNot Nothing Then
+                        Try
+                            If collectState.csj.ViewQuery.Query Is Nothing OrElse collectState.csj.ViewQuery.Query.Trim() = String.Empty Then
+                                aco.InnerXml = "all"
+                                If collectState.csj.CollectResultType = RequestResultType.RawXml Then
+                                    ' With raw XML results and no query, the default is replaced
+                                    ' by a filter on an empty DocIcon value.
+                                    aco.InnerXml = "<Where><Eq><FieldRef Name='DocIcon'/><Value Type='Text'></Value></Eq></Where>"
+                                End If
+                            Else
+                                aco.InnerXml = collectState.csj.ViewQuery.Query
+                            End If
+                            If Not String.IsNullOrWhiteSpace(collectState.csj.ViewQuery.ViewFields) Then
+                                ' The caller's fields are loaded twice. acp is the element that
+                                ' gets sent, and acs is a copy built through F6Jg9.
+                                Me.acs = Me.F6Jg9.CreateNode(XmlNodeType.Element, "ViewFields", "")
+                                acs.InnerXml = collectState.csj.ViewQuery.ViewFields
+                                Me.acp = Me.ack.CreateElement("ViewFields")
+                                Me.acp.InnerXml = collectState.csj.ViewQuery.ViewFields
+                            End If
+                            ' adl collects option fragments. They go into QueryOptions after the
+                            ' Folder element.
+                            If collectState.csj.ViewQuery.DatesInUTC Then
+                                adl = adl & "<DateInUtc>TRUE</DateInUtc>"
+                            End If
+                            ' Scope is only set when EpQHT has no view GUID.
+                            If Me.EpQHT.ViewGuid.Equals(Guid.Empty) Then
+                                If collectState.csj.ViewQuery.RecursiveScope Then
+                                    adl = adl & "<ViewAttributes Scope=""Recursive"" />"
+                                Else
+                                    adl = adl & "<ViewAttributes Scope=""Default"" />"
+                                End If
+                            End If
+                            If collectState.csj.ViewQuery.IncludeMandatoryColumns Then
+                                adl = adl & "<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>"
+                            Else
+                                adl = adl & "<IncludeMandatoryColumns>FALSE</IncludeMandatoryColumns>"
+                            End If
+                        Catch ex As Exception
+                            ' Any failure leaves the options built so far and carries on.
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "Preparing query, viewfields and viewattributes ", ex.Message)
+                        End Try
+                    End If
+                    ' The view's own fields are fetched only when the caller gave none.
+                    If Me.acp Is Nothing AndAlso Not collectState.csj.ViewGuid.Equals(Guid.Empty) Then
+                        Try
+                            Me.aci = New ViewManagement.Views()
+                            aci.Url = HttpRequestManager.AwVhNZ(collectState.csj.Url, HttpRequestManager.iavSvZ.View)
+                            aci.Credentials = Me.acg.Credentials
+                            Me.acg.AssociateCredentialConfiguration(aci, collectState.csj.Url)
+                            acp = aci.GetView(collectState.csj.ListGuid.ToString(), collectState.csj.ViewGuid.ToString())("ViewFields")
+                            acs = acp.CloneNode(True)
+                        Catch exWebErr As SoapException
+                            ' A SOAP fault falls back to the default fields below. Any other
+                            ' exception skips that fallback and reaches the outer handler, after
+                            ' Finally has disposed the Views proxy.
+                            acp = Nothing
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "Collecting view", exWebErr.Detail.InnerText)
+                        Finally
+                            If Me.aci IsNot Nothing Then
+                                Me.aci.Dispose()
+                                Me.aci = Nothing
+                            End If
+                        End Try
+                    End If
+                    ' Default field set. It is used when no fields came from the caller or the
+                    ' view.
+                    If Me.acp Is Nothing Then
+                        Me.acp = ack.CreateElement("ViewFields")
+                        Me.acp.InnerXml = "<FieldRef Name='ID'/>" & "<FieldRef Name='FSObjType'/>" & "<FieldRef Name='DocIcon'/>" & "<FieldRef Name='Created'/>" & "<FieldRef Name='Modified'/>" & "<FieldRef Name='Author'/>" & "<FieldRef Name='Editor'/>"
+                        Me.acs = Me.F6Jg9.CreateNode(XmlNodeType.Element, "ViewFields", "")
+                        Me.acs.InnerXml = Me.acp.InnerXml
+                    End If
+                    Try
+                        ' This proxy is kept. The asynchronous GetListItems calls and their
+                        ' completion handler use it.
+                        Me.ach = New ListManagement.Lists()
+                        ach.Url = HttpRequestManager.AwVhNZ(collectState.csj.Url, HttpRequestManager.iavSvZ.List)
+                        ach.Credentials = Me.acg.Credentials
+                        acg.AssociateCredentialConfiguration(ach, collectState.csj.Url)
+                        Dim listElement As XmlElement
+                        ' A missing RootFolder, ServerTemplate or BaseType attribute, or a
+                        ' non-numeric template or type, ends up in the outer handler.
+                        listElement = Me.acg.Soap.r6tE3Z(collectState.csj.Url, collectState.csj.ListGuid, "", False)
+                        Me.ada = listElement.Attributes("RootFolder").Value
+                        Me.k1YOL = CInt(listElement.Attributes("ServerTemplate").Value)
+                        Me.adj = CInt(listElement.Attributes("BaseType").Value)
+                        ' An empty relative URL means the query targets the list's root folder.
+                        If collectState.csj.RelativeUrl = String.Empty Then
+                            acy = ada
+                        End If
+                        If collectState.csj.CollectResultType = RequestResultType.DataRow Then
+                            Me.acx = New Hashtable()
+                            Me.acv = New DataTable("MetadataSchema")
+                            Me.acv.Columns.Add("InternalName")
+                            Me.acv.Columns.Add("DisplayName")
+                            Me.acv.Columns.Add("Type")
+                            Me.XvBOXZ = New DataTable("MetadataProperties")
+                            Dim fieldsElement As XmlElement
+                            fieldsElement = listElement("Fields")
+                            ' Every schema field is compared with every view field, trimmed and
+                            ' case-insensitive. Fields that are not in the view are ignored.
+                            For Each fieldElement As XmlElement In fieldsElement.ChildNodes
+                                For Each viewField As XmlElement In acp
+                                    Dim internalName As String
+                                    internalName = fieldElement.Attributes("Name").Value
+                                    Try
+                                        If String.Equals(viewField.Attributes("Name").Value.Trim(), internalName.Trim(), StringComparison.InvariantCultureIgnoreCase) Then
+                                            Dim displayName As String
+                                            displayName = fieldElement.Attributes("DisplayName").Value
+                                            Dim fieldType As String
+                                            fieldType = fieldElement.Attributes("Type").Value
+                                            Dim isLookup, hasFieldRef As Boolean
+                                            isLookup = fieldElement.HasAttribute("List")
+                                            hasFieldRef = fieldElement.HasAttribute("FieldRef")
+                                            If hasFieldRef AndAlso isLookup AndAlso fieldElement.Attributes("List") IsNot Nothing AndAlso String.Equals(fieldElement.Attributes("List").Value, "Self", StringComparison.InvariantCultureIgnoreCase) Then
+                                                If fieldElement.Attributes("FieldRef") IsNot Nothing Then
+                                                    rowLookupFieldRef = fieldElement.Attributes("FieldRef").Value
+                                                Else
+                                                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", internalName, "The Self lookup field doesn't have the FieldRef value.")
+                                                End If
+                                            End If
+                                            ' The schema row is added before acx.Add and
+                                            ' Columns.Add. If either throws, for example on a
+                                            ' field listed twice, the row remains without a column
+                                            ' and the count check below reports the mismatch.
+                                            Me.JojzH = Me.acv.NewRow()
+                                            Me.JojzH("InternalName") = internalName
+                                            Me.JojzH("DisplayName") = displayName
+                                            Me.JojzH("Type") = fieldType
+                                            Me.acv.Rows.Add(Me.JojzH)
+                                            Me.acx.Add(internalName, fieldType)
+                                            Me.XvBOXZ.Columns.Add(internalName)
+                                            ' Lookups, and fields of the types iv accepts, are
+                                            ' batched separately from the other fields.
+                                            If isLookup OrElse HttpRequestManager.iv(fieldType) Then
+                                                Me.adf.Add(internalName)
+                                                If hasFieldRef AndAlso Not String.IsNullOrEmpty(rowLookupFieldRef) Then
+                                                    Me.adg.Add(internalName, rowLookupFieldRef)
+                                                End If
+                                            End If
+                                        End If
+                                    Catch ex As Exception
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItem", "Schema generation-DataRow", ex.Message)
+                                    End Try
+                                Next
+                            Next
+                        ElseIf Me.acf Is Nothing OrElse Not Me.acf.adw(collectState.csj, acp) Then
+                            acx = New Hashtable()
+                            Dim fieldsElement As XmlElement
+                            fieldsElement = listElement("Fields")
+                            For Each fieldElement As XmlElement In fieldsElement.ChildNodes
+                                For Each viewField As XmlElement In acp
+                                    Try
+                                        Dim internalName As String
+                                        internalName = fieldElement.Attributes("Name").Value.Trim()
+                                        If String.Equals(viewField.Attributes("Name").Value.Trim(), internalName, StringComparison.InvariantCultureIgnoreCase) Then
+                                            Dim fieldType As String
+                                            fieldType = fieldElement.Attributes("Type").Value
+                                            Dim isLookup, hasFieldRef As Boolean
+                                            isLookup = fieldElement.HasAttribute("List")
+                                            hasFieldRef = fieldElement.HasAttribute("FieldRef")
+                                            If hasFieldRef AndAlso isLookup AndAlso fieldElement.Attributes("List") IsNot Nothing AndAlso String.Equals(fieldElement.Attributes("List").Value, "Self", StringComparison.InvariantCultureIgnoreCase) Then
+                                                If fieldElement.Attributes("FieldRef") IsNot Nothing Then
+                                                    schemaLookupFieldRef = fieldElement.Attributes("FieldRef").Value
+                                                Else
+                                                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", internalName, "The Self lookup field doesn't have the FieldRef value.")
+                                                End If
+                                            End If
+                                            acx.Add(internalName, fieldType)
+                                            If isLookup OrElse HttpRequestManager.iv(fieldType) Then
+                                                Me.adf.Add(internalName)
+                                                If hasFieldRef AndAlso Not String.IsNullOrEmpty(schemaLookupFieldRef) Then
+                                                    Me.adg.Add(internalName, schemaLookupFieldRef)
+                                                End If
+                                            End If
+                                        End If
+                                    Catch ex As Exception
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItem", "Schema generation", ex.Message)
+                                    End Try
+                                Next
+                            Next
+                        Else
+                            Me.acx = Me.acf.adv
+                            Me.adf = Me.acf.adu
+                            reuseParentSchema = True
+                        End If
+                        ' Every schema row must have a matching MetadataProperties column. On a
+                        ' mismatch no batches are built and adh and adi are left unchanged.
+                        If collectState.csj.CollectResultType = RequestResultType.DataRow AndAlso Me.XvBOXZ.Columns.Count <> Me.acv.Rows.Count Then
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "An unexpected error seems to be occurred since there was a mismatch in schema and view fields detection")
+                        Else
+                            Dim otherFields As New StringBuilder
+                            Me.ade = Me.adf.Count
+                            ' A child in non-DataRow mode that reuses the parent schema also
+                            ' shares the parent's batches.
+                            If Me.acf Is Nothing OrElse collectState.csj.CollectResultType = RequestResultType.DataRow OrElse Not reuseParentSchema Then
+                                If Me.ade > Me.acg.ListViewLookupThreshold Then
+                                    ' Only when there are more lookups than
+                                    ' ListViewLookupThreshold are they split across several
+                                    ' requests.
+                                    For Each fieldName As String In acx.Keys
+                                        If Not Me.adf.Contains(fieldName) Then
+                                            otherFields.Append(String.Concat("<FieldRef Name='", fieldName, "' />"))
+                                        End If
+                                    Next
+
+                                    If Me.ade > 0 Then
+                                        Dim lookupIndex As Integer = 0
+                                        ' Only the first batch starts with the non-lookup fields.
+                                        ' After chunk.Clear() the later batches hold lookups only.
+                                        Dim chunk As New StringBuilder(otherFields.ToString, 255)
+                                        Dim chunkCount As Integer = 0
+                                        Do
+                                            Dim relatedField As String = String.Empty
+                                            Dim chunkFull As Boolean = False
+                                            Dim lookupField As String = Me.adf.Item(lookupIndex)
+                                            If Me.adg.TryGetValue(lookupField, relatedField) Then
+                                                ' A Self lookup and its FieldRef go in together, and
+                                                ' only while the batch has fewer than 5 lookup refs.
+                                                ' Otherwise the batch is closed and the same lookup
+                                                ' is retried in the next one.
+                                                If chunkCount < 5 Then
+                                                    chunk.Append(String.Concat("<FieldRef Name='", lookupField, "' />"))
+                                                    chunk.Append(String.Concat("<FieldRef Name='", relatedField, "' />"))
+                                                    chunkCount += 2
+                                                    lookupIndex += 1
+                                                Else
+                                                    chunkFull = True
+                                                End If
+                                            Else
+                                                chunk.Append(String.Concat("<FieldRef Name='", lookupField, "' />"))
+                                                chunkCount += 1
+                                                lookupIndex += 1
+                                            End If
+                                            ' Example with a threshold of 3 and five plain lookups
+                                            ' A to E. Batch 1 holds the other fields plus A, B and
+                                            ' C. Batch 2 holds D and E. A pair can push a batch
+                                            ' one ref past the threshold.
+                                            If chunkCount >= Me.acg.ListViewLookupThreshold OrElse lookupIndex >= Me.ade OrElse chunkFull Then
+                                                dc5GX.Add(chunk.ToString())
+                                                chunk.Clear()
+                                                chunkCount = 0
+                                            End If
+                                        Loop While Me.ade > lookupIndex
+                                    End If
+                                Else
+                                    ' Single batch with every matched field. Hashtable order is
+                                    ' unspecified, so the refs do not follow schema order.
+                                    For Each fieldName As String In acx.Keys
+                                        otherFields.Append(String.Concat("<FieldRef Name='", fieldName, "' />"))
+                                    Next
+                                    Me.dc5GX.Add(otherFields.ToString())
+                                End If
+
+                                If Me.acf IsNot Nothing AndAlso collectState.csj.CollectResultType = RequestResultType.RawXml Then
+                                    Dim collectActions As Action() = {AddressOf collectState.csl}
+                                    ' Parallel.Invoke returns only after csl finishes, so the
+                                    ' first request waits for it.
+                                    Parallel.Invoke(collectActions)
+                                End If
+                            Else
+                                Me.dc5GX = Me.acf.dc5GX
+                            End If
+
+                            ' Sending starts from the first batch.
+                            Me.adh = 0
+                            Me.adi = Me.dc5GX.Count
+                        End If
+
+                        Me.acq = listElement("RegionalSettings")
+                        ' A missing Locale or TimeZone element, or a non-numeric value, ends up in
+                        ' the outer handler.
+                        Me.act = System.Convert.ToInt32(Me.acq.GetElementsByTagName("Locale")(0).InnerXml)
+                        Me.T5A7QZ = System.Convert.ToInt32(Me.acq.GetElementsByTagName("TimeZone")(0).InnerXml)
+                        Me.acr = listElement("ServerSettings")
+                        If Me.acr IsNot Nothing Then
+                            Dim serverRelativeUrl As XmlElement
+                            serverRelativeUrl = Me.acr.Item("ServerRelativeUrl")
+                            If serverRelativeUrl IsNot Nothing Then
+                                Me.acz = serverRelativeUrl.InnerText
+                            End If
+                        Else
+                            ' Without ServerSettings, the site path is derived from the list's
+                            ' root folder.
+                            Me.acz = HttpRequestManager.ir(listElement.Attributes("RootFolder").Value)
+                        End If
+                        ' Makes the folder site-relative. For example, "/sites/team/Docs/2024"
+                        ' with acz "/sites/team" becomes "Docs/2024". The comparison ignores case.
+                        If acy.StartsWith(acz, StringComparison.InvariantCultureIgnoreCase) Then
+                            acy = acy.Substring(acz.Length)
+                            If acy.StartsWith("/") Then
+                                acy = acy.Substring(1)
+                            End If
+                        End If
+                        ' Folder comes first, followed by the options from adl.
+                        Me.acm.InnerXml &= "<Folder>" & acy & "</Folder>" & Me.adl
+                        Try
+                            ' When Url ends with the site path, that path is cut off before
+                            ' RootFolder is appended. Otherwise RootFolder is appended to the full
+                            ' Url.
+                            If collectState.csj.Url.EndsWith(acz, StringComparison.InvariantCulture) Then
+                                Me.adk = collectState.csj.Url.Remove(collectState.csj.Url.LastIndexOf(acz, StringComparison.InvariantCultureIgnoreCase)) & Me.ada
+                            Else
+                                Me.adk = collectState.csj.Url & Me.ada
+                            End If
+                        Catch ex As Exception
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", "Preparing list url", ex.Message)
+                        End Try
+                    Catch exWebErr As SoapException
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", "Preparing request Xml", exWebErr.Detail.InnerText)
+                        ' The RemotingException thrown here is caught again by the outer handler.
+                        ' A SOAP fault therefore waits about 20 seconds in total and arrives
+                        ' wrapped twice.
+                        Thread.Sleep(10000)
+                        Throw New RemotingException(exWebErr.Detail.InnerText, exWebErr)
+                    End Try
+                    If collectState.csj.CollectResultType = RequestResultType.DataRow Then
+                        Me.acu = New DataSet("Metadata")
+                        Me.acu.Tables.Add(Me.acv)
+                        Me.acu.Tables.Add(Me.XvBOXZ)
+                    End If
+                    Me.adb = 0
+                    Me.adc = 0
+                    ' The handler is attached before the first send, so the completion of that
+                    ' call reaches adr.
+                    AddHandler ach.GetListItemsCompleted, AddressOf adr
+                    SendCollectListItemRequest()
+                Catch ex As Exception
+                    Dim details As String = collectState.csj.Url & ", " & collectState.csj.RelativeUrl & ", " & acy & ", " & aco.OuterXml
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.ListItemCollector", "CollectListItem", details)
+                    Thread.Sleep(10000)
+                    Throw New RemotingException("CollectListItem failed: " & details, ex)
+                End Try
+            End Sub
+
+            ''' <summary>
+            ''' Sends batch adh asynchronously. Exceptions here are logged and not rethrown, and adm
+            ''' is set to False.
+            ''' </summary>
+            Private Sub SendCollectListItemRequest()
+                Me.EpQHT.OnPrepareCollect()
+                Try
+                    ' The batch replaces the view fields before the cancel check. An empty dc5GX
+                    ' throws here and goes to the general handler.
+                    Me.acp.InnerXml = Me.dc5GX(adh)
+                    If Me.acg.CancelRequested Then
+                        Me.CancelCollect()
+                        Return
+                    End If
+                    If Me.EpQHT.ViewGuid.Equals(Guid.Empty) Then
+                        ' Requests 50 rows per call. Without a view GUID the view name is passed
+                        ' as Nothing.
+                        Me.ach.GetListItemsAsync(Me.EpQHT.ListGuid.ToString(), Nothing, Me.aco, Me.acp, 50, Me.acm, Nothing)
+                    Else
+                        Me.ach.GetListItemsAsync(Me.EpQHT.ListGuid.ToString(), Me.EpQHT.ViewGuid.ToString(), Me.aco, Me.acp, 50, Me.acm, Nothing)
+                    End If
+                Catch exWebErr As System.Net.WebException
+                    ' A WebException at this point is logged together with its status, the item
+                    ' count adc, the query options and the batch that was being sent.
+                    Me.adm = False
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Message)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", exWebErr.Status.ToString())
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me.adc & "] items")
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem(timeout)", "Process has been quited at [" & Me.acm.InnerXml & "]")
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me.acp.InnerXml)
+                Catch ex As Exception
+                    Me.adm = False
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", ex.Message)
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me.adc & "] items")
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("HttpRequestManager", "CollectListItem", "Process has been quited at [" & Me.acm.InnerXml & "]")
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "SendCollectListItemRequest", Me.adh, Me.acp.InnerXml)
+                End Try
+            End Sub
+
+        End Class
+#End Region
+    End Class
+End Namespace

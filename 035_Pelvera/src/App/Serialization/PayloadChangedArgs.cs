@@ -1,0 +1,10 @@
+namespace App.Serialization
+{
+    public class PayloadChangedArgs : PayloadArgs
+    {
+        public PayloadChangedArgs(PayloadData payload)
+            : base(payload)
+        {
+        }
+    }
+}

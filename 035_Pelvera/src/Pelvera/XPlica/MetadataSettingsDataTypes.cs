@@ -1,0 +1,197 @@
+using System;
+
+
+namespace Pelvera.XPlica
+{
+    /// <summary>
+    /// Specifies Name constraints based on SharePoint/File System.
+    /// </summary>
+    public enum NameOptions
+    {
+        /// <summary>
+        /// Name constraints based on specified limits in the task.
+        /// </summary>
+        PreserveAfterEncoding,
+        /// <summary>
+        /// Name constraints will be followed based on destination(SharePoint) limits.
+        /// </summary>
+        SharePointEncodingRules,
+        /// <summary>
+        /// Name constraints will be followed based on destination(File System) limits.
+        /// </summary>
+        FileSystemEncodingRules,
+    }
+
+    /// <summary>
+    /// Specifies content type options from SharePoint.
+    /// </summary>
+    public enum ContentTypeOptions
+    {
+        /// <summary>
+        /// Content type metadata was available with the source.
+        /// </summary>
+        FromSource,
+        /// <summary>
+        /// Content type metadata will be picked from SharePoint.
+        /// </summary>
+        FromSharePoint,
+        /// <summary>
+        /// Content type metadata will not be imported.
+        /// </summary>
+        DoNotImport,
+        /// <summary>
+        /// Content type metadata will be mapped to an existing SharePoint content type.
+        /// </summary>
+        MapToExisting,
+        /// <summary>
+        /// Content type metadata will be mapped to a content type column in SharePoint.
+        /// </summary>
+        SharePointColumn,
+    }
+
+    /// <summary>
+    /// Specifies approver comments options from SharePoint
+    /// </summary>
+    public enum ApproverCommentOptions
+    {
+        /// <summary>
+        /// Approver comments metadata was available with the source.
+        /// </summary>
+        FromSource,
+        /// <summary>
+        /// Approver comments will be picked from SharePoint.
+        /// </summary>
+        FromSharePoint,
+        /// <summary>
+        /// Approver comments will be imported to a SharePoint column.
+        /// </summary>
+        SharePointColumn
+    }
+
+    /// <summary>
+    /// Specifies date options from SharePoint/File System.
+    /// </summary>
+    public enum SystemDateUpdateOptions
+    {
+        /// <summary>
+        /// SharePoint dates will be updated with the corresponding dates.
+        /// </summary>
+        SharePointColumn,
+        /// <summary>
+        /// File System dates will be updated with the corresponding dates.
+        /// </summary>
+        FileSystemColumn,
+        /// <summary>
+        /// Specified in the task.
+        /// </summary>
+        NotApplicable,
+    }
+
+    /// <summary>
+    /// Specifies System user options from SharePoint/File System.
+    /// </summary>
+    public enum SystemUserUpdateOptions
+    {
+        /// <summary>
+        /// SharePoint users will be updated
+        /// </summary>
+        SharePointColumn,
+        /// <summary>
+        /// File System users will be updated
+        /// </summary>
+        FileSystemColumn,
+        /// <summary>
+        /// Users will not get applied.
+        /// </summary>
+        NotApplicable,
+    }
+
+    /// <summary>
+    /// Specifies content approval status options from SharePoint.
+    /// </summary>
+    public enum ContentApprovalStatusOptions
+    {
+        /// <summary>
+        /// Approval status metadata was available with the source.
+        /// </summary>
+        FromSource,
+        /// <summary>
+        /// Approval status metadata will be mapped to an existing SharePoint moderation
+        /// status(Pending, approved or, rejected).
+        /// </summary>
+        FromSharePoint,
+        /// <summary>
+        /// Approval status metadata will not be imported.
+        /// </summary>
+        DoNotImport,
+        /// <summary>
+        /// Approval status metadata will be mapped to an existing SharePoint moderation
+        /// status(Pending, approved or, rejected).
+        /// </summary>
+        MapToExisting,
+        /// <summary>
+        /// Approval status metadata will be mapped to a status column in SharePoint.
+        /// </summary>
+        SharePointColumn,
+    }
+
+    /// <summary>
+    /// Chooses whether a shared check-in comment is applied to imported items. FromSource is the
+    /// first member, so it is the value an unset field or a missing XML attribute takes.
+    /// </summary>
+    public enum CheckInCommentOptions
+    {
+        /// <summary>
+        /// Common Check In Comments will be applied on imported items.
+        /// </summary>
+        FromSource,
+        /// <summary>
+        /// Common Check In Comments will not applied on imported items
+        /// </summary>
+        DoNotImport
+    }
+
+    // Type of the Alternate value - File/Folder Created/Modified by/date
+    public enum AlternatevlaueType
+    {
+        /// <summary>
+        /// Specifies alternate value for Document Created By.
+        /// </summary>
+        FileCreatedBy,
+
+        /// <summary>
+        /// Specifies alternate value for Document Modified By.
+        /// </summary>
+        FileModifiedBy,
+
+        /// <summary>
+        /// Specifies alternate value for Document Created Date.
+        /// </summary>
+        FileCreatedDate,
+
+        /// <summary>
+        /// Specifies alternate value for Document Modified Date.
+        /// </summary>
+        FileModifiedDate,
+
+        /// <summary>
+        /// Specifies alternate value for Folder Created By.
+        /// </summary>
+        FolderCreatedBy,
+
+        /// <summary>
+        /// Specifies alternate value for Folder Modified By.
+        /// </summary>
+        FolderModifiedBy,
+
+        /// <summary>
+        /// Specifies alternate value for Folder Created Date.
+        /// </summary>
+        FolderCreatedDate,
+
+        /// <summary>
+        /// Specifies alternate value for Folder Modified Date.
+        /// </summary>
+        FolderModifiedDate,
+    }
+}

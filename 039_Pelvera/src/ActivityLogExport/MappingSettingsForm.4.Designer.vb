@@ -1,0 +1,6 @@
+Namespace ActivityLogExport
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class MappingSettingsForm
+    Inherits System.Windows.Forms.Form
+End Class
+End Namespace

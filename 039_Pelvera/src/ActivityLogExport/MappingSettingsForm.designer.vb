@@ -1,0 +1,106 @@
+Namespace ActivityLogExport
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class MappingSettingsForm
+    Inherits System.Windows.Forms.Form
+    Implements AppHost.IColumnEditor, AppHost.IColumnPage, AppHost.IFormState
+
+    Friend WithEvents TopPanel As System.Windows.Forms.Panel
+    Friend WithEvents MainSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents MainLeftPanel As System.Windows.Forms.Panel
+    Friend WithEvents RefreshButton As System.Windows.Forms.Button
+    Friend WithEvents ItemsListView As System.Windows.Forms.ListView
+    Friend WithEvents NameColumnHeader As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ListPanel2 As System.Windows.Forms.Panel
+    Friend WithEvents AddButton As System.Windows.Forms.Button
+    Friend WithEvents SelectionListView As System.Windows.Forms.ListView
+    Friend WithEvents IdColumnHeader As System.Windows.Forms.ColumnHeader
+    Friend WithEvents DetailPanel As System.Windows.Forms.Panel
+    Friend WithEvents DetailSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents DetailTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DetailLabel As System.Windows.Forms.Label
+    Friend WithEvents SaveButton2 As System.Windows.Forms.Button
+    Friend WithEvents SearchTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents SearchLabel As System.Windows.Forms.Label
+    Friend WithEvents SearchPanel As System.Windows.Forms.Panel
+    Friend WithEvents FooterPanel As System.Windows.Forms.Panel
+    Friend WithEvents RecordsGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents KeyColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ValueColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GridPanel As System.Windows.Forms.Panel
+    Friend WithEvents MainToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripStatusLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolStripSaveButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripDivider As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripRefreshButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolbarPanel As System.Windows.Forms.Panel
+    Friend WithEvents StatusLabel As System.Windows.Forms.Label
+    Friend WithEvents StatusPanel As System.Windows.Forms.Panel
+    Friend WithEvents OuterSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents InnerSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents PreviewPanel As System.Windows.Forms.Panel
+    Friend WithEvents RecentListView As System.Windows.Forms.ListView
+    Friend WithEvents SizeColumnHeader As System.Windows.Forms.ColumnHeader
+    Friend WithEvents HistoryPanel As System.Windows.Forms.Panel
+    Friend WithEvents HistoryListView As System.Windows.Forms.ListView
+    Friend WithEvents DateColumnHeader As System.Windows.Forms.ColumnHeader
+    Friend WithEvents FilterPanel As System.Windows.Forms.Panel
+    Friend WithEvents FilterSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents FilterLabel As System.Windows.Forms.Label
+    Friend WithEvents CancelButton As System.Windows.Forms.Button
+    Friend WithEvents FilterTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents TitleLabel As System.Windows.Forms.Label
+    Friend WithEvents TitlePanel As System.Windows.Forms.Panel
+    Friend WithEvents EditableGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents NotesColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CodeColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents EditorPanel As System.Windows.Forms.Panel
+    Friend WithEvents SecondaryToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents SecondaryStatusLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents SecondaryActionButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SecondaryDivider As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExportButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExportPanel As System.Windows.Forms.Panel
+    Friend WithEvents ExportLabel As System.Windows.Forms.Label
+    Friend WithEvents ButtonPanel2 As System.Windows.Forms.Panel
+    Friend WithEvents ReportSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents ReportPanel2 As System.Windows.Forms.Panel
+    Friend WithEvents LogSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents LogPanel2 As System.Windows.Forms.Panel
+    Friend WithEvents LogListView As System.Windows.Forms.ListView
+    Friend WithEvents StatusColumnHeader As System.Windows.Forms.ColumnHeader
+    Friend WithEvents LogHeaderPanel As System.Windows.Forms.Panel
+    Friend WithEvents ArchiveListView As System.Windows.Forms.ListView
+    Friend WithEvents TypeColumnHeader As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ArchivePanel As System.Windows.Forms.Panel
+    Friend WithEvents ArchiveSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents ArchiveTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ArchiveLabel As System.Windows.Forms.Label
+    Friend WithEvents CloseButton As System.Windows.Forms.Button
+    Friend WithEvents NoteTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents NoteLabel As System.Windows.Forms.Label
+    Friend WithEvents NotePanel As System.Windows.Forms.Panel
+    Friend WithEvents AuxiliaryPanel As System.Windows.Forms.Panel
+    Friend WithEvents AuxiliaryGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents AuxiliaryGridPanel As System.Windows.Forms.Panel
+    Friend WithEvents ToggleOptionsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ToggleOptionsPanel As System.Windows.Forms.Panel
+    Friend WithEvents BottomToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents BottomStatusLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents BottomActionButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BottomDivider As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BottomHelpButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BottomPanel As System.Windows.Forms.Panel
+    Friend WithEvents BottomLabel As System.Windows.Forms.Label
+    Friend WithEvents BottomSubPanel As System.Windows.Forms.Panel
+    Friend WithEvents FirstLinkLabel As System.Windows.Forms.LinkLabel
+    Friend WithEvents SecondLinkLabel As System.Windows.Forms.LinkLabel
+    Friend WithEvents TopToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents LeftToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents RightToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents BottomToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents ToolStripContent As System.Windows.Forms.ToolStripContentPanel
+    Friend WithEvents ContentHostPanel As System.Windows.Forms.Panel
+    Friend WithEvents HelpLinkLabel2 As System.Windows.Forms.LinkLabel
+
+End Class
+End Namespace

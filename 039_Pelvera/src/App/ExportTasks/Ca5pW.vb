@@ -1,0 +1,723 @@
+#Region " Imports "
+
+Imports usynL
+Imports ExportWizard
+Imports Pelvera.XPlica.Exporting.Model
+Imports Pelvera.XPlica
+Imports ActivityLogExport
+
+#End Region
+
+Namespace App.ExportTasks
+
+    Partial Public Class WebCopyTaskView
+        Inherits ExportViewBase
+        Implements IExportTaskHost
+
+#Region " Constructors "
+
+        ''' <summary>
+        ''' Initialize reads m_taskSettings, so it must not run before this assignment.
+        ''' </summary>
+        Public Sub New(ByVal containerControl As Panel, ByVal settings As TaskSettings)
+            MyBase.New(containerControl)
+            Me.__n0fd4403a1edd3cd6b0ac28e1(True)
+            Me.m_taskSettings = settings
+        End Sub
+
+#End Region
+
+#Region " Properties "
+
+        Public Property TaskSettings As TaskSettings Implements IExportTaskHost.TaskSettings
+            Get
+                Return m_taskSettings
+            End Get
+            Set(ByVal value As TaskSettings)
+                m_taskSettings = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' SourceCredential reads this connection, so it must be set before that property is used.
+        ''' </summary>
+        Public Property SourceWeb As __n9571a7e38acef1757c493517.SiteConnection
+            Get
+                Return ppyWz
+            End Get
+            Set(ByVal value As __n9571a7e38acef1757c493517.SiteConnection)
+                ppyWz = value
+            End Set
+        End Property
+
+        Public Property DestinationWeb As __n9571a7e38acef1757c493517.SiteConnection
+            Get
+                Return bzy
+            End Get
+            Set(ByVal value As __n9571a7e38acef1757c493517.SiteConnection)
+                bzy = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Reading this before SourceWeb is set throws a NullReferenceException.
+        ''' </summary>
+        Public ReadOnly Property SourceCredential As System.Net.ICredentials Implements IExportTaskHost.SourceCredential
+            Get
+                Return ppyWz.RequestManager.eCA40Z()
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Reading this before DestinationWeb is set throws a NullReferenceException.
+        ''' </summary>
+        Public ReadOnly Property DestinationCredential As System.Net.ICredentials Implements IExportTaskHost.DestinationCredential
+            Get
+                Return bzy.RequestManager.eCA40Z()
+            End Get
+        End Property
+
+        Public Property HasXPlicaServices As Boolean Implements IExportTaskHost.HasXPlicaServices
+            Get
+                Return m_hasXPlicaServices
+            End Get
+            Set(ByVal value As Boolean)
+                m_hasXPlicaServices = value
+            End Set
+        End Property
+
+        Public Property HasSourceXPlicaServices As Boolean Implements IExportTaskHost.HasSourceXPlicaServices
+            Get
+                Return m_hasSourceXPlicaServices
+            End Get
+            Set(ByVal value As Boolean)
+                m_hasSourceXPlicaServices = value
+            End Set
+        End Property
+
+#End Region
+
+#Region " Overrides "
+
+        ''' <summary>
+        ''' The AddLast order is the order in which the wizard shows its pages.
+        ''' </summary>
+        Protected Overrides Sub Initialize()
+
+            ' Populates views to be activated
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hba())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbn())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbm())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbf())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.gwm())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hav())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.haw())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hau())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbb())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.has())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hat())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hax())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbd())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.fyc())
+
+        End Sub
+
+        ''' <summary>
+        ''' Returns Nothing for a name with no case, so callers must handle a missing page. Strings2
+        ''' values are not constants, so each case is compared at run time in order and the first
+        ''' match wins.
+        ''' </summary>
+        Protected Overrides Function CreateFormView(ByVal viewName As String) As WizardPageBase
+
+            Dim view As WizardPageBase = Nothing
+
+            Select Case viewName
+
+                Case Strings2.hba()
+
+                    view = New ExportViewDh(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbn()
+
+                    view = New Hrmy4Z(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbm()
+
+                    view = New Csh83Z(viewName, Me.m_taskSettings)
+
+                Case Strings2.gwm()
+
+                    view = New ExportVersionPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbb()
+
+                    view = New SharePointViewsPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hav()
+
+                    view = New SharePointColumnsPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hau()
+
+                    view = New MetadataLookupPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbc()
+
+                    view = New DateImportPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.haw()
+
+                    view = New MappingTemplatesPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.gsp()
+
+                    view = New ContentTypeWizardPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hat()
+
+                    view = New ExportViewBmpzuz(viewName, Me.m_taskSettings)
+
+                Case Strings2.hax()
+
+                    view = New ItemOptionsPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.has()
+
+                    view = New PermissionsPage(viewName, Me.m_taskSettings, True)
+
+                Case Strings2.gqh()
+
+                    view = New VersioningPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbd()
+
+                    view = New MigrationRulesPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbe()
+
+                    view = New TaskRunView(viewName, Me.m_taskSettings)
+
+                Case Strings2.fyc()
+
+                    view = New AuthenticationSchedulePage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbf()
+
+                    view = New SharePointOptionsPage(viewName, Me.m_taskSettings)
+
+            End Select
+
+            Return view
+
+        End Function
+
+        ''' <summary>
+        ''' Whether or not the page-specific step succeeds, IsDirty is cleared and the base handler
+        ''' runs, so the reset happens once per change and navigation is not blocked. Exceptions are
+        ''' logged and not rethrown.
+        ''' </summary>
+        Protected Overrides Sub OnBeforeDeactiviate()
+
+            Try
+
+                If Me.IsDirty Then
+
+                    Select Case ISOx2.ViewName
+
+                        ' A change on this page disables the later pages built from the settings
+                        ' it edits.
+                        Case Strings2.hau()
+
+                            Me.SetViewEnabled(Strings2.hav(), False)
+                            Me.SetViewEnabled(Strings2.haw(), False)
+                            Me.SetViewEnabled(Strings2.hat(), False)
+                            Me.SetViewEnabled(Strings2.hax(), False)
+
+                        Case Strings2.hbm()
+
+                            Me.SetViewEnabled(Strings2.fyc(), False)
+
+                        Case Strings2.gwm()
+
+                            Me.SetViewEnabled(Strings2.hat(), False)
+
+                    End Select
+
+                End If
+
+            Catch ex As Exception
+
+                Logging.LogManager.GetLogger().WriteToLog(Strings2.hay(), Strings2.haz(), ex.Message)
+
+            Finally
+
+                Me.IsDirty = False
+
+                MyBase.OnBeforeDeactiviate()
+
+            End Try
+
+        End Sub
+
+        Protected Overrides Sub Validate()
+
+            MyBase.Validate()
+
+        End Sub
+
+#End Region
+
+#Region " Methods "
+
+        ''' <summary>
+        ''' Only pages already created and held in __n4fcdf216cded4d1ebcf4b029 are touched. A name
+        ''' that was never created or has been removed is ignored.
+        ''' </summary>
+        Private Sub SetViewEnabled(ByVal name As String, ByVal isEnabled As Boolean)
+
+            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+
+                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).Arc3KZ(isEnabled)
+
+            End If
+
+        End Sub
+
+        ''' <summary>
+        ''' Does nothing if nextName is already in the list, so a page is never listed twice and
+        ''' keeps its current position. Also does nothing if the anchor name is absent, so chained
+        ''' calls depend on each earlier insert having placed its anchor.
+        ''' </summary>
+        Private Sub InsertViewAfter(ByVal name As String, ByVal nextName As String)
+
+            If Not __nc79228f6f72fd3b8f116fcea.Contains(nextName) Then
+
+                Dim nextNode As LinkedListNode(Of String) = __nc79228f6f72fd3b8f116fcea.Find(name)
+
+                If nextNode IsNot Nothing Then
+
+                    __nc79228f6f72fd3b8f116fcea.AddAfter(nextNode, nextName)
+
+                End If
+
+            End If
+
+        End Sub
+
+        ''' <summary>
+        ''' Drops the page from the order and from __n4fcdf216cded4d1ebcf4b029 before disposing it,
+        ''' so the disposed instance can no longer be reached by name. Either step is skipped if the
+        ''' name is absent.
+        ''' </summary>
+        Private Sub RemoveView(ByVal name As String)
+
+            If __nc79228f6f72fd3b8f116fcea.Contains(name) Then
+
+                ' LinkedList.Remove removes the first match, and InsertViewAfter keeps names
+                ' unique, so this removes the only entry.
+                __nc79228f6f72fd3b8f116fcea.Remove(name)
+
+            End If
+
+            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+
+                Dim view As WizardPageBase = Me.__n4fcdf216cded4d1ebcf4b029(name)
+                Me.__n4fcdf216cded4d1ebcf4b029.Remove(name)
+                view.Dispose()
+
+            End If
+
+        End Sub
+
+#End Region
+
+#Region " Memebers "
+
+        Private m_taskSettings As TaskSettings
+        Private m_credential As System.Net.ICredentials
+        Private m_hasXPlicaServices As Boolean
+        Private m_hasSourceXPlicaServices As Boolean
+
+#End Region
+
+    End Class
+
+    Partial Public Class BulkWebTaskView
+        Inherits ExportViewBase
+        Implements IExportTaskHost
+
+#Region " Constructors "
+
+        ''' <summary>
+        ''' Initialize reads m_taskSettings, so it must not run before this assignment.
+        ''' </summary>
+        Public Sub New(ByVal containerControl As Panel, ByVal settings As TaskSettings)
+            MyBase.New(containerControl)
+            Me.__n0fd4403a1edd3cd6b0ac28e1(True)
+            Me.m_taskSettings = settings
+        End Sub
+
+#End Region
+
+#Region " Properties "
+
+        Public Property TaskSettings As TaskSettings Implements IExportTaskHost.TaskSettings
+            Get
+                Return m_taskSettings
+            End Get
+            Set(ByVal value As TaskSettings)
+                m_taskSettings = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' SourceCredential reads this connection, so it must be set before that property is used.
+        ''' </summary>
+        Public Property SourceWeb As __n9571a7e38acef1757c493517.SiteConnection
+            Get
+                Return ppyWz
+            End Get
+            Set(ByVal value As __n9571a7e38acef1757c493517.SiteConnection)
+                ppyWz = value
+            End Set
+        End Property
+
+        Public Property DestinationWeb As __n9571a7e38acef1757c493517.SiteConnection
+            Get
+                Return cae
+            End Get
+            Set(ByVal value As __n9571a7e38acef1757c493517.SiteConnection)
+                cae = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Reading this before SourceWeb is set throws a NullReferenceException.
+        ''' </summary>
+        Public ReadOnly Property SourceCredential As System.Net.ICredentials Implements IExportTaskHost.SourceCredential
+            Get
+                Return ppyWz.RequestManager.eCA40Z()
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Reading this before DestinationWeb is set throws a NullReferenceException.
+        ''' </summary>
+        Public ReadOnly Property DestinationCredential As System.Net.ICredentials Implements IExportTaskHost.DestinationCredential
+            Get
+                Return cae.RequestManager.eCA40Z()
+            End Get
+        End Property
+
+        Public Property HasXPlicaServices As Boolean Implements IExportTaskHost.HasXPlicaServices
+            Get
+                Return m_hasXPlicaServices
+            End Get
+            Set(ByVal value As Boolean)
+                m_hasXPlicaServices = value
+            End Set
+        End Property
+
+        Public Property HasSourceXPlicaServices As Boolean Implements IExportTaskHost.HasSourceXPlicaServices
+            Get
+                Return m_hasSourceXPlicaServices
+            End Get
+            Set(ByVal value As Boolean)
+                m_hasSourceXPlicaServices = value
+            End Set
+        End Property
+
+#End Region
+
+#Region " Overrides "
+
+        ''' <summary>
+        ''' The page order depends on the settings at construction time. Validate later adds or
+        ''' drops pages when the settings change.
+        ''' </summary>
+        Protected Overrides Sub Initialize()
+
+            ' Populates views to be activated
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hba())
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbp())
+
+            ' hbo, hbk, hbg and hbj are only listed when the retry option is not ImSJ5l.
+            If Me.m_taskSettings.retry.[option] <> RetrySettings.retry.ImSJ5l Then
+
+                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbo())
+
+                ' Contains here is a substring test on the returned string.
+                If Not Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftn()) Then
+
+                    __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbk())
+
+                End If
+
+                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbg())
+
+                If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftm()) Then
+
+                    __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbj())
+
+                End If
+
+            End If
+
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbh())
+
+            ' hbl and hbi are always added together and in this order.
+            If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.gvc()) Or Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.gvd()) Then
+
+                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbl())
+                __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbi())
+
+            End If
+
+            __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.fyc())
+
+        End Sub
+
+        Protected Overrides Function CreateFormView(ByVal viewName As String) As WizardPageBase
+
+            Dim view As WizardPageBase = Nothing
+
+            Select Case viewName
+
+                Case Strings2.hba()
+
+                    view = New ExportViewDh(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbn()
+
+                    view = New Hrmy4Z(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbg()
+
+                    view = New BulkExportVersionPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbh()
+
+                    view = New BulkImportUserInfoPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbo()
+
+                    view = New Csh83Z(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbl()
+
+                    view = New BulkExportSecurityPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbp()
+
+                    view = New SiteCredentialsPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbj()
+
+                    view = New BulkImportPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbi()
+
+                    view = New WebPartsPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbk()
+
+                    view = New BulkExportGeneralPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hat()
+
+                    view = New ExportViewBmpzuz(viewName, Me.m_taskSettings)
+
+                Case Strings2.hax()
+
+                    view = New ItemOptionsPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.gqh()
+
+                    view = New VersioningPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.hbd()
+
+                    view = New MigrationRulesPage(viewName, Me.m_taskSettings)
+
+                Case Strings2.fyc()
+
+                    view = New AuthenticationSchedulePage(viewName, Me.m_taskSettings)
+
+            End Select
+
+            Return view
+
+        End Function
+
+        ''' <summary>
+        ''' Whether or not the page-specific step succeeds, IsDirty is cleared and the base handler
+        ''' runs. Exceptions are logged and not rethrown.
+        ''' </summary>
+        Protected Overrides Sub OnBeforeDeactiviate()
+
+            Try
+
+                If Me.IsDirty Then
+
+                    Select Case ISOx2.ViewName
+
+                        Case Strings2.hbk()
+
+                            ' The page list is rebuilt first. Pages that Validate removes are then
+                            ' skipped by SetViewEnabled, and the ones kept are disabled.
+                            Me.Validate()
+
+                            Me.SetViewEnabled(Strings2.hbg(), False)
+                            Me.SetViewEnabled(Strings2.hbh(), False)
+                            Me.SetViewEnabled(Strings2.hbi(), False)
+                            Me.SetViewEnabled(Strings2.hbj(), False)
+
+                        Case Strings2.hbm()
+
+                            Me.SetViewEnabled(Strings2.fyc(), False)
+
+                        Case Strings2.gwm()
+
+                            Me.SetViewEnabled(Strings2.hat(), False)
+
+                    End Select
+
+                End If
+
+            Catch ex As Exception
+
+                Logging.LogManager.GetLogger().WriteToLog(Strings2.hay(), Strings2.haz(), ex.Message)
+
+            Finally
+
+                Me.IsDirty = False
+
+                MyBase.OnBeforeDeactiviate()
+
+            End Try
+
+        End Sub
+
+        ''' <summary>
+        ''' Nothing is added or removed when the settings string equals ftn.
+        ''' </summary>
+        Protected Overrides Sub Validate()
+
+            If Me.m_taskSettings.__n092b58ae8835945738faf618() <> Strings2.ftn() Then
+
+                If Me.m_taskSettings.BulkGeneralSettings.[option] = BulkGeneralSettings.IncludeDescendants.ByJHKx5 Then
+
+                    ' These pages are removed and disposed. hbl is left in the list.
+                    Me.RemoveView(Strings2.hbg())
+                    Me.RemoveView(Strings2.hbh())
+                    Me.RemoveView(Strings2.hbi())
+                    Me.RemoveView(Strings2.hbj())
+
+                Else
+
+                    ' This anchors the chain below. If hbk is not in the list, hbg is not inserted
+                    ' and none of the following inserts find their anchor.
+                    Me.InsertViewAfter(Strings2.hbk(), Strings2.hbg())
+
+                    If Me.m_taskSettings.__n092b58ae8835945738faf618().Contains(Strings2.ftm()) Then
+
+                        ' Worked example: [hba, hbp, hbo, hbk, fyc] becomes [hba, hbp, hbo, hbk,
+                        ' hbg, hbj, hbh, fyc]. Pages already present keep their place, so hbh
+                        ' added by Initialize is not moved.
+                        Me.InsertViewAfter(Strings2.hbg(), Strings2.hbj())
+                        Me.InsertViewAfter(Strings2.hbj(), Strings2.hbh())
+
+                    Else
+
+                        ' These three inserts are chained: each new page becomes the anchor for
+                        ' the next one.
+                        Me.InsertViewAfter(Strings2.hbg(), Strings2.hbh())
+                        Me.InsertViewAfter(Strings2.hbh(), Strings2.hbl())
+                        Me.InsertViewAfter(Strings2.hbl(), Strings2.hbi())
+
+                    End If
+
+                End If
+
+            End If
+
+            MyBase.Validate()
+
+        End Sub
+
+
+#End Region
+
+#Region " Methods "
+
+        ''' <summary>
+        ''' Only pages already created and held in __n4fcdf216cded4d1ebcf4b029 are touched. Names
+        ''' never created or already removed are ignored.
+        ''' </summary>
+        Private Sub SetViewEnabled(ByVal name As String, ByVal isEnabled As Boolean)
+
+            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+
+                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).Arc3KZ(isEnabled)
+
+            End If
+
+        End Sub
+
+        ''' <summary>
+        ''' Does nothing if nextName is already listed, which keeps names unique, or if the anchor
+        ''' name is absent.
+        ''' </summary>
+        Private Sub InsertViewAfter(ByVal name As String, ByVal nextName As String)
+
+            If Not __nc79228f6f72fd3b8f116fcea.Contains(nextName) Then
+
+                Dim nextNode As LinkedListNode(Of String) = __nc79228f6f72fd3b8f116fcea.Find(name)
+
+                If nextNode IsNot Nothing Then
+
+                    __nc79228f6f72fd3b8f116fcea.AddAfter(nextNode, nextName)
+
+                End If
+
+            End If
+
+        End Sub
+
+        ''' <summary>
+        ''' Drops the page from the order and from __n4fcdf216cded4d1ebcf4b029 before disposing it,
+        ''' so the disposed instance can no longer be reached by name. Either step is skipped if the
+        ''' name is absent.
+        ''' </summary>
+        Private Sub RemoveView(ByVal name As String)
+
+            If __nc79228f6f72fd3b8f116fcea.Contains(name) Then
+
+                __nc79228f6f72fd3b8f116fcea.Remove(name)
+
+            End If
+
+            If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
+
+                Dim view As WizardPageBase = Me.__n4fcdf216cded4d1ebcf4b029(name)
+                Me.__n4fcdf216cded4d1ebcf4b029.Remove(name)
+                view.Dispose()
+
+            End If
+
+        End Sub
+
+#End Region
+
+#Region " Memebers "
+
+        Private m_taskSettings As TaskSettings
+        Private m_credential As System.Net.ICredentials
+        Private m_hasXPlicaServices As Boolean
+        Private m_hasSourceXPlicaServices As Boolean
+
+#End Region
+
+    End Class
+
+End Namespace

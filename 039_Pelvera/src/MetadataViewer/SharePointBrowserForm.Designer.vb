@@ -1,0 +1,84 @@
+Namespace MetadataViewer
+Partial Class SharePointBrowserForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PrimaryButton As System.Windows.Forms.Button
+    Friend WithEvents IconList As System.Windows.Forms.ImageList
+    Friend WithEvents SecondaryButton As System.Windows.Forms.Button
+    Friend WithEvents MainTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents StatusLabel2 As System.Windows.Forms.Label
+    Friend WithEvents HeaderPanel As System.Windows.Forms.Panel
+    Friend WithEvents TitleLabel As System.Windows.Forms.Label
+    Friend WithEvents ContentPanel As System.Windows.Forms.Panel
+    Friend WithEvents SidePanel As System.Windows.Forms.Panel
+    Friend WithEvents MainSplitter As System.Windows.Forms.Splitter
+    Friend WithEvents TreePanel As System.Windows.Forms.Panel
+    Friend WithEvents DetailPanel As System.Windows.Forms.Panel
+    Friend WithEvents FooterPanel As System.Windows.Forms.Panel
+    Friend WithEvents SearchTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents InfoLabel As System.Windows.Forms.Label
+    Friend WithEvents OuterSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents PrimaryTree As ITreeModel.FolderTreeView
+    Friend WithEvents MainTabControl As System.Windows.Forms.TabControl
+    Friend WithEvents GeneralTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents InnerSplitContainer As System.Windows.Forms.SplitContainer
+    Friend WithEvents SecondaryTree As ITreeModel.FolderTreeView
+    Friend WithEvents DetailTabControl As System.Windows.Forms.TabControl
+    Friend WithEvents FirstTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents SecondTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents ItemList As ITreeModel.ItemListView
+    Friend WithEvents ListPanel As System.Windows.Forms.Panel
+    Friend WithEvents GridView As System.Windows.Forms.DataGridView
+    Friend WithEvents MainToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripTitle As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolbarButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolbarActionButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolbarPanel As System.Windows.Forms.Panel
+    Friend WithEvents MoveToBottomButton As System.Windows.Forms.Button
+    Friend WithEvents CancelButton As System.Windows.Forms.Button
+    Friend WithEvents BrowseButton As System.Windows.Forms.Button
+    Friend WithEvents ApplyButton2 As System.Windows.Forms.Button
+    Friend WithEvents RowContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents TreeContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ExtraButton As System.Windows.Forms.Button
+    Friend WithEvents CaptionLabel As System.Windows.Forms.Label
+    Friend WithEvents InputTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents BottomToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents FilterDropDown As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents FileMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolbarNewButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MenuSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents StatusToolLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolbarOpenButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents HistoryDropDown As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents HelpMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SortDropDown As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents SecondaryToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents LanguageDropDown As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents OptionsMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolsMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolbarCopyButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolbarSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolbarLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolbarPasteButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ViewDropDown As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents WindowMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpTopicMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RunButton As System.Windows.Forms.Button
+    Friend WithEvents FooterLabel As System.Windows.Forms.Label
+    Friend WithEvents NameTextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents ValueTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents CloseButton As System.Windows.Forms.Button
+    Friend WithEvents ThirdTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents NameColumn As System.Windows.Forms.ColumnHeader
+    Friend WithEvents SizeColumn2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents StatusToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolbarHelpButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents VersionLabel As System.Windows.Forms.ToolStripLabel
+
+End Class
+End Namespace

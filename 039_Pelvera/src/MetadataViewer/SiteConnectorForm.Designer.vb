@@ -1,0 +1,302 @@
+Namespace MetadataViewer
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class SiteConnectorForm
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(SiteConnectorForm))
+        Me.TitlePanel = New System.Windows.Forms.Panel()
+        Me.BannerSeperatorGroupBox = New System.Windows.Forms.GroupBox()
+        Me.WebServiceStatusBox = New System.Windows.Forms.PictureBox()
+        Me.DescriptionLabel = New System.Windows.Forms.Label()
+        Me.DismissButton = New System.Windows.Forms.Button()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.URLTextBox = New System.Windows.Forms.TextBox()
+        Me.URLLabel = New System.Windows.Forms.Label()
+        Me.Panel3 = New System.Windows.Forms.Panel()
+        Me.SiteDashboardView = New System.Windows.Forms.DataGridView()
+        Me.SiteUrlColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.IndicatorColumn = New System.Windows.Forms.DataGridViewImageColumn()
+        Me.SharedCredentialColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.RemoveButton = New System.Windows.Forms.Button()
+        Me.VerifyAllButton = New System.Windows.Forms.Button()
+        Me.ConnectButton = New System.Windows.Forms.Button()
+        Me.FooterPanel = New System.Windows.Forms.Panel()
+        Me.FooterSeperatorGroupBox = New System.Windows.Forms.GroupBox()
+        Me.TitlePanel.SuspendLayout()
+        CType(Me.WebServiceStatusBox, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.Panel3.SuspendLayout()
+        CType(Me.SiteDashboardView, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.FooterPanel.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'TitlePanel
+        '
+        Me.TitlePanel.BackColor = System.Drawing.Color.White
+        Me.TitlePanel.Controls.Add(Me.BannerSeperatorGroupBox)
+        Me.TitlePanel.Controls.Add(Me.WebServiceStatusBox)
+        Me.TitlePanel.Controls.Add(Me.DescriptionLabel)
+        Me.TitlePanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.TitlePanel.Location = New System.Drawing.Point(0, 0)
+        Me.TitlePanel.Name = "TitlePanel"
+        Me.TitlePanel.Size = New System.Drawing.Size(464, 58)
+        Me.TitlePanel.TabIndex = 0
+        '
+        'BannerSeperatorGroupBox
+        '
+        Me.BannerSeperatorGroupBox.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.BannerSeperatorGroupBox.Location = New System.Drawing.Point(0, 55)
+        Me.BannerSeperatorGroupBox.Name = "BannerSeperatorGroupBox"
+        Me.BannerSeperatorGroupBox.Size = New System.Drawing.Size(464, 3)
+        Me.BannerSeperatorGroupBox.TabIndex = 3
+        Me.BannerSeperatorGroupBox.TabStop = False
+        '
+        'WebServiceStatusBox
+        '
+        Me.WebServiceStatusBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.WebServiceStatusBox.Image = My.Resources.WS_Green
+        Me.WebServiceStatusBox.Location = New System.Drawing.Point(412, 11)
+        Me.WebServiceStatusBox.Name = "WebServiceStatusBox"
+        Me.WebServiceStatusBox.Size = New System.Drawing.Size(40, 40)
+        Me.WebServiceStatusBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        Me.WebServiceStatusBox.TabIndex = 2
+        Me.WebServiceStatusBox.TabStop = False
+        '
+        'DescriptionLabel
+        '
+        Me.DescriptionLabel.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.DescriptionLabel.BackColor = System.Drawing.Color.White
+        Me.DescriptionLabel.Location = New System.Drawing.Point(12, 11)
+        Me.DescriptionLabel.Name = "Label1"
+        Me.DescriptionLabel.Size = New System.Drawing.Size(384, 36)
+        Me.DescriptionLabel.TabIndex = 0
+        Me.DescriptionLabel.Text = "Unverified Delete::S"
+        '
+        'DismissButton
+        '
+        Me.DismissButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.DismissButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.DismissButton.Location = New System.Drawing.Point(371, 7)
+        Me.DismissButton.Name = "Cancel_Button"
+        Me.DismissButton.Size = New System.Drawing.Size(75, 23)
+        Me.DismissButton.TabIndex = 6
+        Me.DismissButton.Text = "Close"
+        '
+        'Label3
+        '
+        Me.Label3.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label3.Location = New System.Drawing.Point(8, 66)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(444, 43)
+        Me.Label3.TabIndex = 1
+        Me.Label3.Text = resources.GetString("Label3.Text")
+        '
+        'URLTextBox
+        '
+        Me.URLTextBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.URLTextBox.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
+        Me.URLTextBox.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.HistoryList
+        Me.URLTextBox.Location = New System.Drawing.Point(46, 119)
+        Me.URLTextBox.Name = "URLTextBox"
+        Me.URLTextBox.Size = New System.Drawing.Size(319, 21)
+        Me.URLTextBox.TabIndex = 3
+        '
+        'URLLabel
+        '
+        Me.URLLabel.AutoSize = True
+        Me.URLLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.URLLabel.Location = New System.Drawing.Point(8, 122)
+        Me.URLLabel.Name = "URLLabel"
+        Me.URLLabel.Size = New System.Drawing.Size(35, 13)
+        Me.URLLabel.TabIndex = 2
+        Me.URLLabel.Text = "URL:"
+        '
+        'Panel3
+        '
+        Me.Panel3.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Panel3.Controls.Add(Me.SiteDashboardView)
+        Me.Panel3.Controls.Add(Me.RemoveButton)
+        Me.Panel3.Controls.Add(Me.VerifyAllButton)
+        Me.Panel3.Location = New System.Drawing.Point(39, 146)
+        Me.Panel3.Name = "Panel3"
+        Me.Panel3.Size = New System.Drawing.Size(413, 186)
+        Me.Panel3.TabIndex = 5
+        '
+        'SiteDashboardView
+        '
+        Me.SiteDashboardView.AllowUserToAddRows = False
+        Me.SiteDashboardView.AllowUserToDeleteRows = False
+        Me.SiteDashboardView.AllowUserToResizeRows = False
+        Me.SiteDashboardView.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.SiteDashboardView.ColumnHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.[Single]
+        Me.SiteDashboardView.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.SiteUrlColumn, Me.IndicatorColumn, Me.SharedCredentialColumn})
+        Me.SiteDashboardView.Location = New System.Drawing.Point(7, 0)
+        Me.SiteDashboardView.MultiSelect = False
+        Me.SiteDashboardView.Name = "WebSsoDashboardView"
+        Me.SiteDashboardView.RowHeadersVisible = False
+        Me.SiteDashboardView.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.SiteDashboardView.Size = New System.Drawing.Size(400, 154)
+        Me.SiteDashboardView.TabIndex = 0
+        '
+        'SiteUrlColumn
+        '
+        Me.SiteUrlColumn.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
+        Me.SiteUrlColumn.DataPropertyName = "SiteUrl"
+        Me.SiteUrlColumn.Frozen = True
+        Me.SiteUrlColumn.HeaderText = "Site Collections"
+        Me.SiteUrlColumn.Name = "SiteUrlColumn"
+        Me.SiteUrlColumn.ReadOnly = True
+        Me.SiteUrlColumn.Width = 250
+        '
+        'IndicatorColumn
+        '
+        Me.IndicatorColumn.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.AllCellsExceptHeader
+        Me.IndicatorColumn.Frozen = True
+        Me.IndicatorColumn.HeaderText = ""
+        Me.IndicatorColumn.Image = My.Resources.CON_Inactive
+        Me.IndicatorColumn.Name = "IndicatorColumn"
+        Me.IndicatorColumn.Width = 5
+        '
+        'SharedCredentialColumn
+        '
+        Me.SharedCredentialColumn.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.AllCells
+        Me.SharedCredentialColumn.DataPropertyName = "SharedCredential"
+        Me.SharedCredentialColumn.HeaderText = "Shared Credential"
+        Me.SharedCredentialColumn.Name = "SharedCredentialColumn"
+        Me.SharedCredentialColumn.ReadOnly = True
+        Me.SharedCredentialColumn.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.SharedCredentialColumn.Width = 63
+        '
+        'RemoveButton
+        '
+        Me.RemoveButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.RemoveButton.ImageAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.RemoveButton.Location = New System.Drawing.Point(332, 160)
+        Me.RemoveButton.Name = "RemoveButton"
+        Me.RemoveButton.Size = New System.Drawing.Size(75, 23)
+        Me.RemoveButton.TabIndex = 2
+        Me.RemoveButton.Text = "Remove"
+        Me.RemoveButton.UseVisualStyleBackColor = True
+        '
+        'VerifyAllButton
+        '
+        Me.VerifyAllButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.VerifyAllButton.ImageAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.VerifyAllButton.Location = New System.Drawing.Point(7, 160)
+        Me.VerifyAllButton.Name = "VerifyAllButton"
+        Me.VerifyAllButton.Size = New System.Drawing.Size(75, 23)
+        Me.VerifyAllButton.TabIndex = 1
+        Me.VerifyAllButton.Text = "Verify All"
+        Me.VerifyAllButton.UseVisualStyleBackColor = True
+        '
+        'ConnectButton
+        '
+        Me.ConnectButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ConnectButton.Location = New System.Drawing.Point(371, 117)
+        Me.ConnectButton.Name = "ConnectButton"
+        Me.ConnectButton.Size = New System.Drawing.Size(75, 23)
+        Me.ConnectButton.TabIndex = 4
+        Me.ConnectButton.Text = "Verify"
+        Me.ConnectButton.UseVisualStyleBackColor = True
+        '
+        'FooterPanel
+        '
+        Me.FooterPanel.Controls.Add(Me.FooterSeperatorGroupBox)
+        Me.FooterPanel.Controls.Add(Me.DismissButton)
+        Me.FooterPanel.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.FooterPanel.Location = New System.Drawing.Point(0, 335)
+        Me.FooterPanel.Name = "FooterPanel"
+        Me.FooterPanel.Size = New System.Drawing.Size(464, 38)
+        Me.FooterPanel.TabIndex = 6
+        '
+        'FooterSeperatorGroupBox
+        '
+        Me.FooterSeperatorGroupBox.Dock = System.Windows.Forms.DockStyle.Top
+        Me.FooterSeperatorGroupBox.Location = New System.Drawing.Point(0, 0)
+        Me.FooterSeperatorGroupBox.Name = "FooterSeperatorGroupBox"
+        Me.FooterSeperatorGroupBox.Size = New System.Drawing.Size(464, 3)
+        Me.FooterSeperatorGroupBox.TabIndex = 7
+        Me.FooterSeperatorGroupBox.TabStop = False
+        '
+        'SiteConnectorForm
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.DismissButton
+        Me.ClientSize = New System.Drawing.Size(464, 373)
+        Me.Controls.Add(Me.FooterPanel)
+        Me.Controls.Add(Me.ConnectButton)
+        Me.Controls.Add(Me.Panel3)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.URLTextBox)
+        Me.Controls.Add(Me.URLLabel)
+        Me.Controls.Add(Me.TitlePanel)
+        Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "WS_Delete_Dialog"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Show
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Remove"
+        Me.TitlePanel.ResumeLayout(False)
+        CType(Me.WebServiceStatusBox, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.Panel3.ResumeLayout(False)
+        CType(Me.SiteDashboardView, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.FooterPanel.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Private WithEvents TitlePanel As System.Windows.Forms.Panel
+    Friend WithEvents WebServiceStatusBox As System.Windows.Forms.PictureBox
+    Friend WithEvents DescriptionLabel As System.Windows.Forms.Label
+    Friend WithEvents DismissButton As System.Windows.Forms.Button
+    Private WithEvents Label3 As System.Windows.Forms.Label
+    Private WithEvents URLTextBox As System.Windows.Forms.TextBox
+    Private WithEvents URLLabel As System.Windows.Forms.Label
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents RemoveButton As System.Windows.Forms.Button
+    Friend WithEvents VerifyAllButton As System.Windows.Forms.Button
+    Friend WithEvents SiteDashboardView As System.Windows.Forms.DataGridView
+    Friend WithEvents ConnectButton As System.Windows.Forms.Button
+    Private WithEvents BannerSeperatorGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents FooterPanel As System.Windows.Forms.Panel
+    Private WithEvents FooterSeperatorGroupBox As System.Windows.Forms.GroupBox
+
+
+    Friend WithEvents SiteUrlColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents IndicatorColumn As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents SharedCredentialColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+
+
+End Class
+End Namespace
