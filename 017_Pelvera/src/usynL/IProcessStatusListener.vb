@@ -14,5 +14,7 @@ Public Interface IProcessStatusListener
     ''' </summary>
     Delegate Sub StatusUpdateEventHandler(ByVal sender As Object, ByVal e As StatusUpdateEventArgs)
 
+    Event ProcessStatusUpdate As StatusUpdateEventHandler
+
 End Interface
 End Namespace

@@ -41,6 +41,7 @@ Public Class TextReader
             Dim textDelimiterStarted As Boolean = False
             Dim fieldCompleted As Boolean = False
             Dim previousChar As Char = ChrW(0)
+            Dim quotePairStarted As Boolean = False
             Dim fields As New List(Of String)
             Dim currentChar As Char
             Dim fieldBuilder As New StringBuilder()
@@ -52,17 +53,19 @@ Public Class TextReader
                 index += 1
                 currentChar = currentline(i)
                 If currentChar = """"c Then
-                    ' Validate that the index is less then the length. Only then will we be able
-                    ' to read the next char
-                    If i < length - 1 AndAlso currentline(i + 1) = currentChar Then
+                    If quotePairStarted Then
+                        ' Second quote of a doubled pair inside quotes: "a""b" gives a"b.
+                        fieldBuilder.Append(currentChar)
+                        quotePairStarted = False
+                    ElseIf textDelimiterStarted AndAlso i < length - 1 AndAlso currentline(i + 1) = currentChar Then
+                        ' Validate that the index is less then the length. Only then will we be able
+                        ' to read the next char
                         ' Two text delimiters side by side. The next loop reads the second one.
-                    ElseIf previousChar <> currentChar Then
+                        quotePairStarted = True
+                    Else
                         ' A lone quote opens or closes a quoted section and is not copied into the
                         ' field.
                         textDelimiterStarted = Not textDelimiterStarted
-                    ElseIf textDelimiterStarted Then
-                        ' Second quote of a doubled pair inside quotes: "a""b" gives a"b.
-                        fieldBuilder.Append(currentChar)
                     End If
                 ElseIf currentChar.ToString() = textDelimiter Then
                     If textDelimiterStarted = False Then
@@ -262,13 +265,12 @@ Public Class TextReader
                             If ExtractedMetadataTable.Columns.Count = fieldValues.Count() Then
                                 ExtractedMetadataTable.Rows.Add(fieldValues)
                             Else
-                                Dim cellCounter As Integer = 1
+                                Dim cellCounter As Integer = 0
                                 Dim extractedTableRow As DataRow = ExtractedMetadataTable.NewRow()
 
                                 For Each header As String In fieldValues
-                                    ' Fields are written from column index 1, so column 0 stays
-                                    ' null. Fields beyond the last column make the indexer throw
-                                    ' into the Catch.
+                                    ' Fields are written from the first column on. Fields beyond
+                                    ' the last column make the indexer throw into the Catch.
                                     extractedTableRow(cellCounter) = header
                                     cellCounter += 1
                                 Next
@@ -293,7 +295,7 @@ Public Class TextReader
                     If ExtractedMetadataTable.Columns.Count = remainingFields.Count() Then
                         ExtractedMetadataTable.Rows.Add(remainingFields)
                     Else
-                        Dim cellCounter As Integer = 1
+                        Dim cellCounter As Integer = 0
                         Dim extractedTableRow As DataRow = ExtractedMetadataTable.NewRow()
 
                         For Each header As String In remainingFields

@@ -467,6 +467,9 @@ Namespace Pelvera.Windows.Application.Logging
                 If os IsNot Nothing Then
                     errorStreamWriter.WriteLine(String.Format(My.m.io(), My.m.ip(), os.Platform.ToString()))
                     errorStreamWriter.WriteLine(String.Format(My.m.io(), My.m.iq(), os.Version.ToString()))
+                    ' Where WMI cannot be queried (no WMI on this platform), the processor lines
+                    ' are left out and the header is still completed.
+                    Try
                     query = New SelectQuery(My.m.ir())
                     If query IsNot Nothing Then
                         search = New ManagementObjectSearcher(query)
@@ -490,6 +493,8 @@ Namespace Pelvera.Windows.Application.Logging
                         End If
                         query = Nothing
                     End If
+                    Catch ex As Exception When TypeOf ex Is NotImplementedException OrElse TypeOf ex Is ManagementException
+                    End Try
 					Dim currentHeader As LogHeader = New LogHeader
 
                     If _logHeaders IsNot Nothing Then

@@ -6,12 +6,9 @@ Namespace Pelvera.Windows.Application.UI
     Public Interface IWizardViewTransition
         ''' <summary>
         ''' All flags are read-only; views report them, and SetButtonVisibility and
-        ''' SendInvalidateRequest receive the view holding them.
+        ''' SendInvalidateRequest receive the view holding them. The flags are declared
+        ''' in IWizardView, the name the views implement them by.
         ''' </summary>
-        ReadOnly Property SupportsNext() As Boolean
-        ReadOnly Property SupportsBack() As Boolean
-        ReadOnly Property SupportsFinish() As Boolean
-        ReadOnly Property SupportsCancel() As Boolean
-        ReadOnly Property ValidateOnBack() As Boolean
+        Inherits IWizardView
     End Interface
 End Namespace

@@ -421,7 +421,7 @@ Public Class UsageInformationDialog
                         ' Once the evaluation has expired, the day count is recomputed from the
                         ' start date and includes the start day. Started on the 1st and viewed on
                         ' the 10th, it gives 10. Before expiry Product.EvalNthDay is shown as is.
-                        If Product.IsEvalPeriodExpired() Then
+                        If Product.IsEvalPeriodExpired Then
                             Dim currentDate As DateTime = DateTime.Today
                             Dim expiryDate As DateTime = currentDate.Date
                             Dim ts As TimeSpan = expiryDate.Subtract(DateTime.Parse(ProductStatisticsManager.EvalStartedDate, System.Globalization.CultureInfo.InvariantCulture))
@@ -444,7 +444,7 @@ Public Class UsageInformationDialog
                         ' Read-only and read-write licences count from ValidFromDate when it is
                         ' set, parsed with the current culture. Otherwise they count from the
                         ' evaluation start date, parsed with the invariant culture.
-                        If Product.IsEvalPeriodExpired() Then
+                        If Product.IsEvalPeriodExpired Then
                             If Not String.IsNullOrEmpty(Product.ValidFromDate) Then
                                 Dim currentDate As DateTime = DateTime.Today
                                 Dim expiryDate As DateTime = currentDate.Date

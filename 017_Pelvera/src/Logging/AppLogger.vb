@@ -1,0 +1,25 @@
+Imports Pelvera.Windows.Application.Logging
+
+Namespace Logging
+    ''' <summary>
+    ''' The application's shared error log writer under the names its callers use; both are
+    ''' ErrorLog.ActiveErrorLogWriter.
+    ''' </summary>
+    Public NotInheritable Class AppLogger
+
+        Private Sub New()
+        End Sub
+
+        Public Shared ReadOnly Property Instance() As IErrorLogWriter
+            Get
+                Return ErrorLog.ActiveErrorLogWriter
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property jyKMkZ() As IErrorLogWriter
+            Get
+                Return Instance
+            End Get
+        End Property
+    End Class
+End Namespace
