@@ -8,9 +8,9 @@ using System.Runtime.InteropServices;
 using System.Security;
 using Encryption;
 
-namespace Encryption
+namespace Pelvera.DMS
 {
-	public class ProfileManager
+	public class ProfileManagerBase
 	{
 		private const string PassPhrase = "<passphrase>";
 
@@ -40,7 +40,7 @@ namespace Encryption
 			string username = string.Empty;
 			string password = string.Empty;
 
-			if (ProfileExists(profileName))
+			if (IsProfileExists(profileName))
 			{
 				try
 				{
@@ -107,7 +107,7 @@ namespace Encryption
 			string username = string.Empty;
 			string item = string.Empty;
 
-			if (ProfileExists(profileName))
+			if (IsProfileExists(profileName))
 			{
 				try
 				{
@@ -161,7 +161,7 @@ namespace Encryption
 		/// <returns></returns>
 		public static string GetProfilePasswordString(string profileName)
 		{
-			if (ProfileExists(profileName))
+			if (IsProfileExists(profileName))
 			{
 				try
 				{
@@ -198,7 +198,7 @@ namespace Encryption
 		/// </summary>
 		/// <param name="profileName"></param>
 		/// <returns></returns>
-		public static bool ProfileExists(string profileName)
+		public static bool IsProfileExists(string profileName)
 		{
 			bool result = false;
 			Credential credential = new Credential(profileName)
@@ -330,11 +330,12 @@ namespace Encryption
 			SecureString secureString = null;
 			Credential credential = null;
 			bool result = false;
-			if (ProfileExists(profileName))
+			if (IsProfileExists(profileName))
 			{
 				try
 				{
 					credential = new Credential(profileName);
+					credential.Target = profileName;
 					credential.Type = CredentialType.Generic;
 					credential.Load();
 					secureString = new SecureString();
@@ -381,7 +382,7 @@ namespace Encryption
 			bool result = false;
 			try
 			{
-				if (ProfileExists(profileName))
+				if (IsProfileExists(profileName))
 				{
 					Credential credential = new Credential(profileName)
 					{
@@ -407,11 +408,12 @@ namespace Encryption
 			string result = string.Empty;
 			string username = string.Empty;
 			string password = string.Empty;
-			if (ProfileExists(profileName))
+			if (IsProfileExists(profileName))
 			{
 				try
 				{
 					credential = new Credential(profileName);
+					credential.Target = profileName;
 					credential.Type = CredentialType.Generic;
 					credential.Load();
 					string text2;
@@ -477,18 +479,18 @@ namespace Encryption
 			}
 		}
 
-		internal static void SetCredentials(string profileName, string password)
+		internal static void LazyAddProfile(string profileName, string password)
 		{
 			currentProfileName = profileName;
 			currentPassword = password;
 		}
 
-		internal static bool SaveCredentials()
+		internal static bool CommitLazyAdd()
 		{
-			return ProfileExists(currentProfileName) ? UpdateProfile(currentProfileName, currentPassword) : AddProfile(currentProfileName, currentPassword);
+			return IsProfileExists(currentProfileName) ? UpdateProfile(currentProfileName, currentPassword) : AddProfile(currentProfileName, currentPassword);
 		}
 
-		internal static string CurrentProfile => currentProfileName;
+		internal static string LazyUserName => currentProfileName;
 
 		internal static ICredentials GetCurrentNetworkCredential()
 		{

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Text;
+using Pelvera.Windows.Application.Logging;
 
 namespace Logging
 {
@@ -242,6 +243,30 @@ namespace Logging
 		/// Gets the diag writer instance.
 		/// </summary>
 		public static ILogWriter Current => writer;
+
+		/// <summary>
+		/// Gets the application's error log writer.
+		/// </summary>
+		public static IErrorLogWriter GetLogger()
+		{
+			return ErrorLog.ActiveErrorLogWriter;
+		}
+
+		/// <summary>
+		/// Gets the application's error log writer.
+		/// </summary>
+		public static IErrorLogWriter GetLogWriter()
+		{
+			return ErrorLog.ActiveErrorLogWriter;
+		}
+
+		/// <summary>
+		/// Gets the application's error log writer.
+		/// </summary>
+		public static IErrorLogWriter Instance()
+		{
+			return ErrorLog.ActiveErrorLogWriter;
+		}
 
 		/// <summary>
 		/// Traces the inner action.

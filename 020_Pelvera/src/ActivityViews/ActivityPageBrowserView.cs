@@ -124,5 +124,9 @@ namespace ActivityViews
 				return this;
 			}
 		}
+
+		object IWizardPage.View => ViewReference;
+
+		object IWizardPage.ContentView => Browser;
 	}
 }

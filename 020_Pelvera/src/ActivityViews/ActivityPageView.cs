@@ -96,6 +96,10 @@ namespace ActivityViews
             get { return this; }
         }
 
+        object IWizardPage.View => PageView;
+
+        object IWizardPage.ContentView => GridControl;
+
         #endregion
 
         #region Data Grid View Management

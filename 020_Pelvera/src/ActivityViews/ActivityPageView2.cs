@@ -55,6 +55,10 @@ namespace ActivityViews {
             get { return this; }
         }
 
+        object IWizardPage.View => PageView;
+
+        object IWizardPage.ContentView => GridControl;
+
         /// <summary>
         /// The note label starts hidden; setting any footer text, even empty, makes it visible, and
         /// nothing here hides it again.

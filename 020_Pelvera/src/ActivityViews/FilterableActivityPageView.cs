@@ -73,6 +73,8 @@ namespace ActivityViews
 
         public object ContentGridControl { get { return this.contentGridView; } }
         public object ViewHost { get { return this; } }
+        object IWizardPage.View => ViewHost;
+        object IWizardPage.ContentView => ContentGridControl;
 
         /// <summary>
         /// This page has no footer: reads always return an empty string and writes are discarded.

@@ -64,10 +64,10 @@ namespace ActivityViews
             }
             else
             {
-                var items = from token in Tokenizer.Tokenize(richTextBox.Text).Cast<TextToken>() where token.Type == TextTokenType.Open_Bracket select token;
+                var items = from token in FormulaLexer.Tokenize(richTextBox.Text).Cast<TextToken>() where token.Type == TextTokenType.Open_Bracket select token;
                 if (items.Count() > 0)
                 {
-                    richTextBox.SelectionStart = items.Last().Start + 1;
+                    richTextBox.SelectionStart = items.Last().Index + 1;
                 }
             }
             richTextBox.SelectionLength = 0;
@@ -127,14 +127,14 @@ namespace ActivityViews
         private void HighlightSyntax(RichTextBox text_box)
         {
             bool inside_quote = false;
-            RedrawHelper.SuspendDrawing(text_box);
+            RichTextRedrawHelper.SuspendRedraw(text_box);
             currentWord = "";
 
             // The token list is kept in a field for MarkInvalidFunctions and the key handlers.
-            tokens = Tokenizer.Tokenize(text_box.Text);
+            tokens = FormulaLexer.Tokenize(text_box.Text);
             foreach (TextToken token in tokens)
             {
-                text_box.Select(token.Start, token.Text.Length);
+                text_box.Select(token.Index, token.Text.Length);
 
                 switch (token.Type)
                 {
@@ -156,7 +156,7 @@ namespace ActivityViews
             // count towards the current word.
             foreach (TextToken token in tokens)
             {
-                if (token.Start > caretPosition)
+                if (token.Index > caretPosition)
                 {
                     break;
                 }
@@ -235,7 +235,7 @@ namespace ActivityViews
             {
                 showSuggestions = true;
             }
-            RedrawHelper.ResumeDrawing(text_box);
+            RichTextRedrawHelper.ResumeRedraw(text_box);
         }
 
         /// <summary>

@@ -1,5 +1,7 @@
 using Pelvera.DocKIT;
 
+using ActivityPage = Pelvera.DocKIT.Controls.Page;
+
 namespace ActivityViews {
   /// <summary>
   /// Carries the activity page an event refers to.

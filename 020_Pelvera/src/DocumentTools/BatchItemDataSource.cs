@@ -486,6 +486,20 @@ namespace DocumentTools
             }
         }
 
+        string ISpreadsheetSource.FileName { get => SourcePath; set => SourcePath = value; }
+
+        string ISpreadsheetSource.SheetName { get => SheetName2; set => SheetName2 = value; }
+
+        string ISpreadsheetSource.FilterString { get => Filter; set => Filter = value; }
+
+        string ISpreadsheetSource.Fields { get => SelectColumns; set => SelectColumns = value; }
+
+        DataTable ISpreadsheetSource.ContentTable { get => BatchTable; set => BatchTable = value; }
+
+        OleDbConnection IPagedDataSource.Connection { get => Connection2; set => Connection2 = value; }
+
+        OleDbDataAdapter IPagedDataSource.Adapter { get => DataAdapter; set => DataAdapter = value; }
+
 
         #endregion
 

@@ -222,6 +222,14 @@ namespace DocumentTools
             }
         }
 
+        string IActivityLogViewer.TaskName { get => Caption; set => Caption = value; }
+
+        string IActivityLogViewer.TaskType { get => Description; set => Description = value; }
+
+        string IActivityLogViewer.ActivityLogPath { get => LogFolder; set => LogFolder = value; }
+
+        List<IWizardPage> IActivityLogViewer.TaskActivityPages { get => Columns; set => Columns = value; }
+
         public virtual void Initialize(string pageViewName)
         {
         }

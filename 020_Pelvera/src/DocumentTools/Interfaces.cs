@@ -45,7 +45,25 @@ namespace Pelvera.DocKIT
         ByEvalLimit,
         ByCancellation,
         CouldntContinue,
-        CompletedWithWarnings
+        CompletedWithWarnings,
+        Failed,
+        FailedBeforeStart,
+        CompletedWithErrors,
+        LicenseError,
+        SuccessWithMessage,
+        Aborted,
+        Stopped,
+        Terminated,
+        Complete = Completed,
+        Success = Completed,
+        Succeeded = Completed,
+        CompleteByCancellation = ByCancellation,
+        Canceled = ByCancellation,
+        Cancelled = ByCancellation,
+        CompleteByEvalLimit = ByEvalLimit,
+        SucceededWithWarnings = CompletedWithWarnings,
+        Warning = CompletedWithWarnings,
+        Error = Failed
     }
 }
 namespace Pelvera.DocKIT.Controls

@@ -14,6 +14,8 @@ using Pelvera.DocKIT;
 
 
 
+using ITaskBase = Pelvera.DocKIT.TaskBase;
+
 namespace DocumentTools
 {
     public interface IPermissionMappingView

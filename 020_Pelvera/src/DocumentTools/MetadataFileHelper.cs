@@ -260,9 +260,9 @@ namespace DocumentTools
                     // This replaces the shared table instead of filling it, so any reference held
                     // from GetMetadataTable still points to the old table.
                     m_ParsedDataTable = Pelvera.Windows.Application.Data.OpenXmlManager.GetExtractedMetadataTable(m_FilePath,
-                        m_SheetName, 1, 1, out errorMessage);
+                        m_SheetName, 1, 1, ref errorMessage);
 
-                    rowCount = Pelvera.Windows.Application.Data.OpenXmlManager.GetRowCount(m_FilePath, m_SheetName, out errorMessage);
+                    rowCount = Pelvera.Windows.Application.Data.OpenXmlManager.GetRowCount(m_FilePath, m_SheetName, ref errorMessage);
 
                 }
                 catch (Exception e)
@@ -354,9 +354,9 @@ namespace DocumentTools
             {
                 try
                 {
-                    m_ParsedDataTable = Pelvera.Windows.Application.Data.OpenXmlManager.GetExtractedMetadataTable(m_FilePath, m_SheetName, 1, 1, out errorMessage);
+                    m_ParsedDataTable = Pelvera.Windows.Application.Data.OpenXmlManager.GetExtractedMetadataTable(m_FilePath, m_SheetName, 1, 1, ref errorMessage);
 
-                    rowCount = Pelvera.Windows.Application.Data.OpenXmlManager.GetRowCount(m_FilePath, m_SheetName, out errorMessage);
+                    rowCount = Pelvera.Windows.Application.Data.OpenXmlManager.GetRowCount(m_FilePath, m_SheetName, ref errorMessage);
                 }
                 catch (Exception e)
                 {
@@ -427,9 +427,9 @@ namespace DocumentTools
                 {
                     m_ParsedDataTable.Columns.Clear();
                     // This header-only read is overwritten at once by the paged read below.
-                    m_ParsedDataTable = Pelvera.Windows.Application.Data.OpenXmlManager.GetExtractedMetadataTable(filePath, sheetName, 1, 1, out errorMessage);
+                    m_ParsedDataTable = Pelvera.Windows.Application.Data.OpenXmlManager.GetExtractedMetadataTable(filePath, sheetName, 1, 1, ref errorMessage);
                 }
-                m_ParsedDataTable = Pelvera.Windows.Application.Data.OpenXmlManager.GetExtractedMetadataTable(filePath, sheetName, startIndex + 1, count, out errorMessage);
+                m_ParsedDataTable = Pelvera.Windows.Application.Data.OpenXmlManager.GetExtractedMetadataTable(filePath, sheetName, startIndex + 1, count, ref errorMessage);
             }
             else
             {

@@ -5,6 +5,8 @@ using Pelvera.DocKIT;
 using Pelvera.Windows.Application.Logging;
 using ActivityViews;
 
+using WizardPage = Pelvera.DocKIT.Controls.Page;
+
 namespace DocumentTools {
   public class PageChangingEventArgs {
     private WizardPage targetPage;
@@ -153,7 +155,7 @@ namespace DocumentTools {
         else {
           switch (navigation) {
             case PageNavigation.PreviousPage:
-              if (!current.CanNavigateBack()) {
+              if (!current.CanMoveBack()) {
                 return false;
               }
 
@@ -163,7 +165,7 @@ namespace DocumentTools {
               target = current.PreviousPage;
               break;
             case PageNavigation.NextPage:
-              if (!current.CanNavigateNext()) {
+              if (!current.CanMoveNext()) {
                 return false;
               }
 
@@ -187,7 +189,7 @@ namespace DocumentTools {
         }
         // Freezes painting of the form while pages swap to avoid flicker; the finally block always
         // unlocks it and repaints.
-        NativeMethods.LockWindowUpdate(hostPanel.FindForm().Handle);
+        RichTextRedrawHelper.LockWindowUpdate(hostPanel.FindForm().Handle);
         if (PageChanging != null) {
           args = new PageChangingEventArgs(current, target);
           PageChanging(this, args);
@@ -207,7 +209,7 @@ namespace DocumentTools {
         if (target != null) {
           target.Parent = hostPanel;
           target.Dock = System.Windows.Forms.DockStyle.Fill;
-          if (target.RefreshOnEnter) {
+          if (target.HasDataChanged) {
             target.UpdateView();
           }
           if (target.CanFocus) {
@@ -220,7 +222,7 @@ namespace DocumentTools {
         }
       }
       finally {
-        NativeMethods.LockWindowUpdate(IntPtr.Zero);
+        RichTextRedrawHelper.LockWindowUpdate(IntPtr.Zero);
 
         hostPanel.FindForm().Refresh();
       }

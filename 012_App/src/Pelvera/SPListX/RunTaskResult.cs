@@ -20,7 +20,16 @@ namespace Pelvera.SPListX
 		/// <summary>
 		/// The task is cancelled.
 		/// </summary>
-		ByCancellation
+		ByCancellation,
+		InCompleteByException,
+		Failed,
+		Complete = Completed,
+		CompletedWithSuccess = Completed,
+		Successful = Completed,
+		InCompleteByCancellation = ByCancellation,
+		Cancelled = ByCancellation,
+		InCompleteByEvalLimit = ByEvalLimit,
+		Evaluation = ByEvalLimit
 	}
 
 }

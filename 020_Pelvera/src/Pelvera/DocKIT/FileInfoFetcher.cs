@@ -6,7 +6,7 @@ using System.Data.OleDb;
 using System.Text;
 using Microsoft.Win32;
 
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 
 namespace Pelvera.DocKIT
 {

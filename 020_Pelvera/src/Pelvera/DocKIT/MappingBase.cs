@@ -98,33 +98,33 @@ namespace Pelvera.DocKIT {
     #endregion
 
     /// <summary>
-    /// These static helpers build the same paths without creating folders; they use ".xml", which
-    /// on a case-insensitive file system matches the ".XML" files written above.
+    /// These static helpers build the same paths without creating folders; they use the ".XML" of the
+    /// files written above.
     /// </summary>
     public static string GetTemplateFolder(string templateName) {
       return DocumentTools.AppStorage.SettingsFolder + "\\ColumnMappingTemplates\\" + templateName;
     }
 
     public static string GetTemplateFile(string templateName) {
-      return GetTemplateFolder(templateName) + "\\" + templateName + ".xml";
+      return GetTemplateFolder(templateName) + "\\" + templateName + ".XML";
     }
 
     public static string GetFunctionFile(string templateName) {
-      return GetTemplateFolder(templateName) + "\\function.xml";
+      return GetTemplateFolder(templateName) + "\\function.XML";
     }
 
     public static string GetPermissionMappingFile(string templateName) {
       // The doubled separator gives two backslashes in the path, which Windows file APIs treat as
       // one.
-      return DocumentTools.AppStorage.SettingsFolder + "\\PermissionsMappingTemplates\\\\PermissionMapping\\" + templateName + ".xml";
+      return DocumentTools.AppStorage.SettingsFolder + "\\PermissionsMappingTemplates\\\\PermissionMapping\\" + templateName + ".XML";
     }
 
     public static string GetUserMappingFile(string templateName) {
-      return DocumentTools.AppStorage.SettingsFolder + "\\PermissionsMappingTemplates\\\\UserMapping\\" + templateName + ".xml";
+      return DocumentTools.AppStorage.SettingsFolder + "\\PermissionsMappingTemplates\\\\UserMapping\\" + templateName + ".XML";
     }
 
     public static string GetDomainMappingFile(string templateName) {
-      return DocumentTools.AppStorage.SettingsFolder + "\\PermissionsMappingTemplates\\\\DomainMapping\\" + templateName + ".xml";
+      return DocumentTools.AppStorage.SettingsFolder + "\\PermissionsMappingTemplates\\\\DomainMapping\\" + templateName + ".XML";
     }
   }
 }

@@ -35,7 +35,7 @@ namespace Pelvera.DocKIT {
     /// </summary>
     public static ProductGlobalSettings Load() {
       if (File.Exists(DocumentTools.AppStorage.GlobalSettingsFile)) {
-        ProductGlobalSettings settings = DocumentTools.SettingsStore<ProductGlobalSettings>.Load(DocumentTools.AppStorage.GlobalSettingsFile);
+        ProductGlobalSettings settings = Pelvera.Windows.Application.Data.XmlSerializationManager<ProductGlobalSettings>.Deserialize(DocumentTools.AppStorage.GlobalSettingsFile);
         if (settings == null) {
           settings = new ProductGlobalSettings();
         }
@@ -55,7 +55,7 @@ namespace Pelvera.DocKIT {
       if (Directory.Exists(DocumentTools.AppStorage.DataFolder) == false) {
         Directory.CreateDirectory(DocumentTools.AppStorage.DataFolder);
       }
-      DocumentTools.SettingsStore<ProductGlobalSettings>.Save(this, DocumentTools.AppStorage.GlobalSettingsFile);
+      Pelvera.Windows.Application.Data.XmlSerializationManager<ProductGlobalSettings>.Serialize(this, DocumentTools.AppStorage.GlobalSettingsFile);
     }
   }
 }

@@ -134,33 +134,31 @@ namespace Pelvera.XPlica
         {
             TaskManagerBase.IsO365Template = isO365Template;
             // Unlike the instance properties, the static getters create no folders.
-            return TaskManagerBase.UserMappingFolderpath + "\\" + templateName + ".xml";
+            return TaskManagerBase.UserMappingFolderpath + "\\" + templateName + ".XML";
         }
 
         public static string GetDomainMappingSettingsFile(string templateName, bool isO365Template)
         {
             TaskManagerBase.IsO365Template = isO365Template;
-            return TaskManagerBase.DomainMappingFolderPath + "\\" + templateName + ".xml";
+            return TaskManagerBase.DomainMappingFolderPath + "\\" + templateName + ".XML";
         }
 
         public static string GetColumnMappingSettingsFile(string templateName, bool isO365Template)
         {
             TaskManagerBase.IsO365Template = isO365Template;
-            // The extension case differs from the instance property (".xml"); paths still match on
-            // a case-insensitive file system.
-            return TaskManagerBase.ColumnMappingFolderPath + "\\" + templateName + ".XML";
+            return TaskManagerBase.ColumnMappingFolderPath + "\\" + templateName + ".xml";
         }
 
         public static string GetColumnCreationOptionsSettingsFile(string templateName, bool isO365Template)
         {
             TaskManagerBase.IsO365Template = isO365Template;
-            return TaskManagerBase.ColumnCreationOptionsFolderPath + "\\" + templateName + ".XML";
+            return TaskManagerBase.ColumnCreationOptionsFolderPath + "\\" + templateName + ".xml";
         }
 
         public static string GetListCreationOptionsSettingsFile(string templateName, bool isO365Template)
         {
             TaskManagerBase.IsO365Template = isO365Template;
-            return TaskManagerBase.ListCreationOptionFolderPath + "\\" + templateName + ".XML";
+            return TaskManagerBase.ListCreationOptionFolderPath + "\\" + templateName + ".xml";
         }
 
         public static string GetPermissionMappingSettingsFile(string templateName, bool isO365Template)

@@ -4,7 +4,7 @@ using System.IO;
 using System.Xml;
 using System.Xml.Serialization;
 using Pelvera.Windows.Application.DataControls;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 namespace Pelvera.XPlica
 {
     /// <summary>

@@ -44,7 +44,7 @@ namespace Pelvera.XPlica
 
                 // WQL string literals treat backslash as an escape, so every backslash in the path
                 // is doubled before quoting.
-                var searcher = new ManagementObjectSearcher(string.Format("SELECT Name FROM Win32_share WHERE path = {0}", StringFormat.DoubleQuotes(localFolderName.Replace("\\", "\\\\"))));
+                var searcher = new ManagementObjectSearcher(string.Format("SELECT Name FROM Win32_share WHERE path = {0}", Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(localFolderName.Replace("\\", "\\\\"))));
 
                 // Find the correct ManagementObject using the supplied LocalpathName.
                 var queryCollection = searcher.Get();

@@ -32,7 +32,7 @@ namespace Pelvera.DocKIT.Controls
         public static ColumnManagerSettings LoadOrCreate()
         {
             if (File.Exists(StoredColumnSettingsFile))
-                return SettingsStore<ColumnManagerSettings>.Read(ColumnManagerBase.StoredColumnSettingsFile);
+                return Pelvera.Windows.Application.Data.XmlSerializationManager<ColumnManagerSettings>.Deserialize(ColumnManagerBase.StoredColumnSettingsFile);
             else
                 return new ColumnManagerSettings();
         }
@@ -44,7 +44,7 @@ namespace Pelvera.DocKIT.Controls
         public ColumnManagerSettings Reload()
         {
             if (File.Exists(StoredColumnSettingsFile))
-                return SettingsStore<ColumnManagerSettings>.Read(ColumnManagerBase.StoredColumnSettingsFile);
+                return Pelvera.Windows.Application.Data.XmlSerializationManager<ColumnManagerSettings>.Deserialize(ColumnManagerBase.StoredColumnSettingsFile);
             else
                 return new ColumnManagerSettings();
         }
@@ -54,7 +54,7 @@ namespace Pelvera.DocKIT.Controls
         /// </summary>
         public void Save()
         {
-            SettingsStore<ColumnManagerSettings>.Write(this, ColumnManagerBase.StoredColumnSettingsFile);
+            Pelvera.Windows.Application.Data.XmlSerializationManager<ColumnManagerSettings>.Serialize(this, ColumnManagerBase.StoredColumnSettingsFile);
         }
     
     #endregion

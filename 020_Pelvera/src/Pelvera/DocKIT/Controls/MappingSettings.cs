@@ -52,7 +52,7 @@ namespace Pelvera.DocKIT.Controls
             // the result alone.
             if ((templateName != "") && TemplateExists(templateName))
             {
-                mappingSettings = SettingsStore<MappingSettings>.Load(MappingBase.GetTemplateFile(templateName));
+                mappingSettings = Pelvera.Windows.Application.Data.XmlSerializationManager<MappingSettings>.Deserialize(MappingBase.GetTemplateFile(templateName));
             }
             else
             {
@@ -118,7 +118,7 @@ namespace Pelvera.DocKIT.Controls
         /// </summary>
         public void Save()
         {
-            SettingsStore<MappingSettings>.Save(this, MappingSettingsFile);
+            Pelvera.Windows.Application.Data.XmlSerializationManager<MappingSettings>.Serialize(this, MappingSettingsFile);
         }
 
         /// <summary>
@@ -158,7 +158,7 @@ namespace Pelvera.DocKIT.Controls
             {
                 if (FunctionExists(templateName))
                 {
-                    File.Delete(Path.Combine(AppStorage.DataFolderPath + "\\ColumnMappingTemplates", templateName + "\\function.xml"));
+                    File.Delete(Path.Combine(AppStorage.DataFolderPath + "\\ColumnMappingTemplates", templateName + "\\function.XML"));
                 }
             }
             catch (System.Exception ex)

@@ -4,6 +4,8 @@ using System.Windows.Forms;
 
 using System.Drawing.Printing;
 
+using Navigator = DocumentTools.WizardNavigator;
+
 namespace Pelvera.DocKIT.Controls
 {
     /// <summary>
@@ -132,7 +134,7 @@ namespace Pelvera.DocKIT.Controls
         public int Index
         {
             // Throws if the page has not been given a Navigator.
-            get { return m_Navigator.IndexOf(this); }
+            get { return m_Navigator.IndexOfPage(this); }
         }
 
         [Browsable(false)]

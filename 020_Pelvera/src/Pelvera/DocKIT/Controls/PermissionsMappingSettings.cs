@@ -45,13 +45,13 @@ namespace Pelvera.DocKIT.Controls {
       if (templateName != "") {
         if (userMapping == true && System.IO.File.Exists(MappingBase.GetUserMappingFile(templateName))) {
           // Whatever the store returns is passed on unchanged, including null.
-          return DocumentTools.SettingsStore<PermissionsMappingSettings>.Load(MappingBase.GetUserMappingFile(templateName));
+          return Pelvera.Windows.Application.Data.XmlSerializationManager<PermissionsMappingSettings>.Deserialize(MappingBase.GetUserMappingFile(templateName));
         }
         else if (domainMapping == true && System.IO.File.Exists(MappingBase.GetDomainMappingFile(templateName))) {
-          return DocumentTools.SettingsStore<PermissionsMappingSettings>.Load(MappingBase.GetDomainMappingFile(templateName));
+          return Pelvera.Windows.Application.Data.XmlSerializationManager<PermissionsMappingSettings>.Deserialize(MappingBase.GetDomainMappingFile(templateName));
         }
         else if (System.IO.File.Exists(MappingBase.GetPermissionMappingFile(templateName))) {
-          return DocumentTools.SettingsStore<PermissionsMappingSettings>.Load(MappingBase.GetPermissionMappingFile(templateName));
+          return Pelvera.Windows.Application.Data.XmlSerializationManager<PermissionsMappingSettings>.Deserialize(MappingBase.GetPermissionMappingFile(templateName));
         }
         else {
           return new PermissionsMappingSettings(templateName);
@@ -67,13 +67,13 @@ namespace Pelvera.DocKIT.Controls {
     /// </summary>
     public void Save(bool userMapping, bool domainmapping) {
       if (userMapping == true) {
-        DocumentTools.SettingsStore<PermissionsMappingSettings>.Save(this, UsersMappingSettingsFile);
+        Pelvera.Windows.Application.Data.XmlSerializationManager<PermissionsMappingSettings>.Serialize(this, UsersMappingSettingsFile);
       }
       else if (domainmapping == true) {
-        DocumentTools.SettingsStore<PermissionsMappingSettings>.Save(this, DomainMappingSettingsFile);
+        Pelvera.Windows.Application.Data.XmlSerializationManager<PermissionsMappingSettings>.Serialize(this, DomainMappingSettingsFile);
       }
       else {
-        DocumentTools.SettingsStore<PermissionsMappingSettings>.Save(this, PermissionsMappingSettingsFile);
+        Pelvera.Windows.Application.Data.XmlSerializationManager<PermissionsMappingSettings>.Serialize(this, PermissionsMappingSettingsFile);
       }
     }
 

@@ -135,14 +135,14 @@ Namespace Pelvera.SharePoint.Remoting
 
         Private Function ConnectSearchService() As Boolean
             Dim rslt As Boolean = True
-            Dim searchConnector2010 As PKR2R = Nothing
-            Dim searchConnector2007 As ae = Nothing
+            Dim searchConnector2010 As EnterpriseSearchServiceRequest = Nothing
+            Dim searchConnector2007 As SingleSiteSearchHandler = Nothing
             ' Families numbered 2 or below reuse the cached service once connected. Higher
             ' families build a new connector and replace the service on every call.
             If ((CType(Me.RequestManager.VersionFamily, Integer) <= 2)) Then
                 If (Me.sEMdWZ Is Nothing) Then
                     Try
-                        searchConnector2007 = New ae(Me)
+                        searchConnector2007 = New SingleSiteSearchHandler(Me)
                         Me.sEMdWZ = CType(searchConnector2007.ConnectService, SearchService)
                     Catch ex2007 As Exception
                         ' A failed connection returns False and clears the cached service, so the
@@ -155,7 +155,7 @@ Namespace Pelvera.SharePoint.Remoting
             Else
                 If (searchConnector2010 Is Nothing) Then
                     Try
-                        searchConnector2010 = New PKR2R(Me)
+                        searchConnector2010 = New EnterpriseSearchServiceRequest(Me)
                         Me.sEMdWZ = CType(searchConnector2010.ConnectService, SearchService)
                     Catch ex2010 As Exception
                         rslt = False
@@ -279,7 +279,7 @@ Namespace Pelvera.SharePoint.Remoting
                     Return Me.searchedList
                 End Get
             End Property
-            Public ReadOnly Property SourceUrlType() As RemoteObjectType Implements IListItemCollectRequest.SourceUrlType
+            Public ReadOnly Property SourceUrlType() As RemoteObjectType Implements ISearchRequest.SourceUrlType
                 Get
                     Return Me.sourceType
                 End Get
@@ -299,7 +299,7 @@ Namespace Pelvera.SharePoint.Remoting
                         Me.sourceType = RemoteObjectType.Folder
                         Me.searchedFolder = New SPFolder(listItemResult.ItemName, listItemResult.ItemUrl, _
                                     listItemResult.ListItemAllFieldsText, listItemResult.ListItemAllFields, CType(Nothing, SPFolder), Me.searchedList)
-                    ElseIf (Me.searchedList.BaseType = SPListType.DocumentLibrary) Then
+                    ElseIf (Me.searchedList.BaseType = SPBaseType.DocumentLibrary) Then
                         Me.sourceType = RemoteObjectType.File
                         Me.searchedFile = New SPFile(listItemResult.ItemName, listItemResult.ItemUrl, _
                                     listItemResult.ListItemAllFieldsText, listItemResult.ListItemAllFields, CType(Nothing, SPFolder), Me.searchedList)
@@ -332,7 +332,7 @@ Namespace Pelvera.SharePoint.Remoting
                         Me.sourceType = RemoteObjectType.Folder
                         Me.searchedFolder = New SPFolder(node, Nothing, Me.searchedList)
                     Else
-                        If (Me.searchedList.BaseType = SPListType.DocumentLibrary) Then
+                        If (Me.searchedList.BaseType = SPBaseType.DocumentLibrary) Then
                             Me.sourceType = RemoteObjectType.File
                             Me.searchedFile = New SPFile(node, Nothing, Me.searchedList)
                         Else
@@ -518,20 +518,13 @@ Namespace Pelvera.SharePoint.Remoting
             End Sub
         End Class
 
-        Partial Friend Class UserSearchHandler
-            Implements IMemberSearchRequest
+        Partial Friend Class MemberSearchHandler
             Dim level As MemberSearchType = CType(8, MemberSearchType)
-            Dim web As SPWeb = Nothing
-            Dim foundUser As SPUser = Nothing
-            Dim foundGroup As SPGroup = Nothing
-            Dim principalType As SPPrincipalType = SPPrincipalType.ADUser
-            Dim userId As Integer = -1
-            Dim userGroupRow As Schema.SiteUserGroup.UserGroupRow
 
             Friend Sub New(ByVal web As SPWeb, ByVal ID As Integer)
                 MyBase.New()
-                Me.web = web
-                Me.userId = ID
+                Me._parentWeb = web
+                Me._idx = ID
             End Sub
 
             Public Sub Search(Optional searchLevel As MemberSearchType = MemberSearchType.Any) Implements IMemberSearchRequest.Search
@@ -541,33 +534,33 @@ Namespace Pelvera.SharePoint.Remoting
 
             Private Sub QueryUserName()
                 Dim rows() As DataRow = Nothing
-                Me.userGroupRow = Nothing
-                ' An ID of zero or below skips the lookup and the bhv call.
-                If Me.userId > 0 Then
+                Me._userRow = Nothing
+                ' An ID of zero or below skips the lookup and the DispatchMemberObject call.
+                If Me._idx > 0 Then
                     ' The site user and group table is built and loaded only on first use.
-                    If Me.web.rwLvAZ Is Nothing Then
-                        Me.web.InitializeSiteUserGroupTable()
-                        Me.web.LoadSiteUserGroupTable(False)
+                    If Me._parentWeb.rwLvAZ Is Nothing Then
+                        Me._parentWeb.InitializeSiteUserGroupTable()
+                        Me._parentWeb.LoadSiteUserGroupTable(False)
                     End If
                     Try
-                        If (Not Me.web.rwLvAZ Is Nothing) Then
-                            rows = Me.web.rwLvAZ.Select(("ID=" + StringFormat.Quotes(Me.userId)))
+                        If (Not Me._parentWeb.rwLvAZ Is Nothing) Then
+                            rows = Me._parentWeb.rwLvAZ.Select(("ID=" + StringFormat.Quotes(Me._idx)))
                             ' Only exactly one matching row is accepted. No match or several
                             ' matches leave userGroupRow as Nothing.
                             If rows IsNot Nothing AndAlso rows.Length = 1 Then
-                                Me.userGroupRow = CType(rows(0), Schema.SiteUserGroup.UserGroupRow)
+                                Me._userRow = CType(rows(0), Schema.SiteUserGroup.UserGroupRow)
                             End If
                         End If
                     Catch uex As Exception
-                        Me.userGroupRow = Nothing
+                        Me._userRow = Nothing
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", _
-                            "QueryUserName", "User name not found", Me.userId, uex.Message)
+                            "QueryUserName", "User name not found", Me._idx, uex.Message)
                     Finally
                         rows = Nothing
                     End Try
 
                     ' Runs after any lookup with a positive ID, even when no row was found.
-                    Me.bhv()
+                    Me.DispatchMemberObject()
                 End If
             End Sub
         End Class

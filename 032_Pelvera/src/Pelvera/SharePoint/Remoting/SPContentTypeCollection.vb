@@ -83,7 +83,7 @@ Public NotInheritable Class SPContentTypeCollection
                     MyBase.InnerList.Clear()
                     ' Servers at SPServices or later are read through CSOM; older ones through
                     ' SOAP.
-                    If Me.Web.RequestManager.VersionFamily >= SPVersion.SPServices Then
+                    If Me.Web.RequestManager.VersionFamily >= SPVersionFamily.SharePoint2010 Then
                         Me.Web.RequestManager.CSOM.GetSiteContentTypes(Me.Web, Me.ctXml, MyBase.InnerList)
                     Else
                         Me.Web.RequestManager.Soap.GetSiteContentTypesforList(Me.Web, Me.ctXml, MyBase.InnerList)
@@ -266,13 +266,13 @@ Public NotInheritable Class SPContentTypeCollection
     ''' </summary>
     Friend Sub GetContentTypes()
         If Me.sitecollectionProperties Then
-            If Me.Web.RequestManager.VersionFamily >= SPVersion.SPServices Then
+            If Me.Web.RequestManager.VersionFamily >= SPVersionFamily.SharePoint2010 Then
                 Me.Web.RequestManager.CSOM.GetSiteContentTypes(Me.Web, Me.ctXml, MyBase.InnerList)
             Else
                 Me.Web.RequestManager.Soap.GetSiteContentTypesforList(Me.Web, Me.ctXml, MyBase.InnerList)
             End If
         Else
-            If Me.Web.RequestManager.VersionFamily >= SPVersion.SPServices Then
+            If Me.Web.RequestManager.VersionFamily >= SPVersionFamily.SharePoint2010 Then
                 Me.Web.RequestManager.CSOM.GetContentTypes(Me.Web, Me.List.ID, MyBase.InnerList)
             Else
                 Me.Web.RequestManager.Soap.GetSiteContentTypes(Me.Web, Me.List.ID.ToString, MyBase.InnerList)

@@ -36,7 +36,7 @@ Namespace Pelvera.SharePoint.Remoting
             ' Older request manager families address these built-in columns by their vti_ property
             ' names. The match ignores case, and the mapped name still goes through
             ' GetRpcInternalName below.
-            Select Case (ParentWeb.RequestManager.VersionFamily < SharePointVersion.SharePoint2012)
+            Select Case (ParentWeb.RequestManager.VersionFamily < SPVersionFamily.SharePoint2013)
                 Case True
                     If String.Compare("Title", fldInternal, True, CultureInfo.InvariantCulture) = 0 Then
                         fldInternal = "vti_title"
@@ -123,7 +123,7 @@ Namespace Pelvera.SharePoint.Remoting
                             ' Only the older request manager families get the date rewritten. On
                             ' newer ones the parsed date is discarded and the text is passed on
                             ' exactly as typed.
-                            If ParentWeb.RequestManager.VersionFamily < SharePointVersion.SharePoint2012 Then
+                            If ParentWeb.RequestManager.VersionFamily < SPVersionFamily.SharePoint2013 Then
                                 If ContainingList.DateTimeMetadataValueKind = DateTimeKind.Local Then
                                     ' When the list reports local metadata times, the list's
                                     ' TimeZone is added in minutes before formatting.
@@ -133,7 +133,7 @@ Namespace Pelvera.SharePoint.Remoting
                                 ' the sortable pattern "yyyy-MM-ddTHH:mm:ss" with a literal "Z"
                                 ' appended, and no conversion is done here.
                                 If ParentList.BaseType = SPListTemplateType.DocumentLibrary Then
-                                    value = HttpRequestManager.FormatRpcDate(truedate)
+                                    value = HttpRequestManager.GetRFC1036DateString(truedate)
                                 Else
                                     value = truedate.ToString("s") + "Z"
                                 End If
@@ -564,7 +564,7 @@ Namespace Pelvera.SharePoint.Remoting
             If compiledValue Is Nothing Then compiledValue = String.Empty
             ' A Nothing value leaves compiledRpcText empty.
             If Not value Is Nothing Then
-                If ParentWeb.RequestManager.VersionFamily < SharePointVersion.SharePoint2012 Then
+                If ParentWeb.RequestManager.VersionFamily < SPVersionFamily.SharePoint2013 Then
                     ' Older request managers take a typed RPC token: type letter, read/write
                     ' letter, a bar, then the value. A writable yes/no set to yes becomes "BW|1".
                     ' Newer families get the bare value.

@@ -609,7 +609,7 @@ Namespace Pelvera.SharePoint.Remoting
 
 			Try
 
-				If ParentWeb.RequestManager.VersionFamily < SubscriptionFamilies.Sps2010 Then
+				If ParentWeb.RequestManager.VersionFamily < SPVersionFamily.SharePoint2010 Then
 
 					For Each col As XmlElement In fieldNode.GetElementsByTagName("Fields")(0)
 
@@ -783,7 +783,7 @@ Namespace Pelvera.SharePoint.Remoting
 					Else
 
 						' non cached mode
-						If ParentWeb.Version.Family < SubscriptionFamilies.Sps2010 Then
+						If ParentWeb.Version.Family < SPVersionFamily.SharePoint2010 Then
 							' build the query to get ID of the lookup item.
 
 							result = New XmlDocument()

@@ -71,7 +71,7 @@ Namespace Pelvera.SharePoint.Remoting
 				Dim XmlNodeLog As XmlDocument
 				' Versions before WSS40 read the lookup list through lists.asmx; later versions go
 				' through CSOM. Both branches treat input the same way.
-				If Me.ParentWeb.RequestManager.VersionFamily < VersionEnum.SharePointWss40 Then
+				If Me.ParentWeb.RequestManager.VersionFamily < SPVersionFamily.SharePoint2010 Then
 					Try
 						' A numeric input is taken as the item ID in the lookup list. Any other
 						' input is taken as a display value, and it is kept only if
@@ -334,7 +334,7 @@ Namespace Pelvera.SharePoint.Remoting
 		Friend Function GetRootWebID(ByVal currentWeb As SPWeb) As String
 			Dim rootWebID As String
 			Try
-				If Me.ParentWeb.Version.Family >= VersionEnum.SharePointWss40 Then
+				If Me.ParentWeb.Version.Family >= SPVersionFamily.SharePoint2010 Then
 					Dim clientParentWeb As SPWeb = CType(Me.RequestManager.CSOM.GetClientWebByWebUrlWithContext(Me.ParentWeb.Url), SPWeb)
 					If Not clientParentWeb Is Nothing Then
 						rootWebID = clientParentWeb.ID.ToString()
@@ -415,7 +415,7 @@ Namespace Pelvera.SharePoint.Remoting
 				End If
 				Me._currentEntityReference = 1
 				Me._assignedEntityReference = 1
-				If Not Me._list Is Nothing AndAlso Me._list.ParentWeb.Version.Family >= VersionEnum.SharePointWss40 Then
+				If Not Me._list Is Nothing AndAlso Me._list.ParentWeb.Version.Family >= SPVersionFamily.SharePoint2010 Then
 					Try
 						Dim totalItems As Integer = Me._list.ItemCount
 						Dim throttlingOperationCount As Integer = Me._list.MaxItemsPerThrottledOperation

@@ -214,12 +214,12 @@ Namespace Pelvera.SharePoint.Remoting
             End Function
 
             ''' <summary>
-            ''' Same lookup as GetIDForColumnValue, but returns a DWId0 built from URL, IsFolder and
+            ''' Same lookup as GetIDForColumnValue, but returns a RelativeUrlDetails built from URL, IsFolder and
             ''' ID. Returns Nothing on no match or any error.
             ''' </summary>
-            Friend Function GetRelativeUrlForColumnValue(ByVal columnValue As String) As DWId0
+            Friend Function GetRelativeUrlForColumnValue(ByVal columnValue As String) As RelativeUrlDetails
                 Dim id As String = String.Empty
-                Dim relativeUrl As DWId0 = Nothing
+                Dim relativeUrl As RelativeUrlDetails = Nothing
                 Dim readerSettings As New XmlReaderSettings
                 readerSettings.ProhibitDtd = False
                 readerSettings.ValidationType = ValidationType.DTD
@@ -248,14 +248,14 @@ Namespace Pelvera.SharePoint.Remoting
                                     If isFolderNode.ValueAsBoolean() Then
                                         ' CInt throws on a non-integer ID. The Catch then returns
                                         ' Nothing.
-                                        relativeUrl = New DWId0(urlNode.Value, RemoteObjectType.Folder, CInt(idNode.Value))
+                                        relativeUrl = New RelativeUrlDetails(urlNode.Value, RemoteObjectType.Folder, CInt(idNode.Value))
                                     Else
                                         ' Non-folder items become File only when the list's
                                         ' BaseType is 1. Otherwise they become ListItem.
                                         If m_list.BaseType = 1 Then
-                                            relativeUrl = New DWId0(urlNode.Value, RemoteObjectType.File, CInt(idNode.Value))
+                                            relativeUrl = New RelativeUrlDetails(urlNode.Value, RemoteObjectType.File, CInt(idNode.Value))
                                         Else
-                                            relativeUrl = New DWId0(urlNode.Value, RemoteObjectType.ListItem, CInt(idNode.Value))
+                                            relativeUrl = New RelativeUrlDetails(urlNode.Value, RemoteObjectType.ListItem, CInt(idNode.Value))
                                         End If
 
                                     End If
@@ -569,6 +569,8 @@ Namespace Pelvera.SharePoint.Remoting
 
             Friend Sub New(ByVal parentField As SPField)
                 m_parentField = parentField
+                ' SPField.7.vb reads the same field as SpecifiedField.
+                SpecifiedField = parentField
                 ' Fields without a containing list use the parent web's request manager, and
                 ' taxonomyList stays Nothing.
                 If m_parentField.ContainingList IsNot Nothing Then
@@ -593,10 +595,10 @@ Namespace Pelvera.SharePoint.Remoting
                     Dim workingWebUrl As String = String.Empty
                     If taxonomyList Is Nothing Then
                         workingWebUrl = m_parentField.ParentWeb.Url
-                        taxonomyServiceClient.Url = HttpRequestManager.UrlForService(m_parentField.ParentWeb.Url, HttpRequestManager.ServiceType.TaxonomyService)
+                        taxonomyServiceClient.Url = HttpRequestManager.GetManagementUrl(m_parentField.ParentWeb.Url, HttpRequestManager.SPWebServiceManagementName.TaxonomyService)
                     Else
                         workingWebUrl = taxonomyList.ParentWeb.Url
-                        taxonomyServiceClient.Url = HttpRequestManager.UrlForService(taxonomyList.ParentWeb.Url, HttpRequestManager.ServiceType.TaxonomyService)
+                        taxonomyServiceClient.Url = HttpRequestManager.GetManagementUrl(taxonomyList.ParentWeb.Url, HttpRequestManager.SPWebServiceManagementName.TaxonomyService)
                     End If
 
                     taxonomyServiceClient.Credentials = requestManager.Credentials
@@ -764,10 +766,10 @@ Namespace Pelvera.SharePoint.Remoting
                     Dim workingWebUrl As String = String.Empty
                     If taxonomyList Is Nothing Then
                         workingWebUrl = m_parentField.ParentWeb.Url
-                        taxonomyServiceClientBTmr.Url = HttpRequestManager.UrlForService(m_parentField.ParentWeb.Url, HttpRequestManager.ServiceType.TaxonomyService)
+                        taxonomyServiceClientBTmr.Url = HttpRequestManager.GetManagementUrl(m_parentField.ParentWeb.Url, HttpRequestManager.SPWebServiceManagementName.TaxonomyService)
                     Else
                         workingWebUrl = taxonomyList.ParentWeb.Url
-                        taxonomyServiceClientBTmr.Url = HttpRequestManager.UrlForService(taxonomyList.ParentWeb.Url, HttpRequestManager.ServiceType.TaxonomyService)
+                        taxonomyServiceClientBTmr.Url = HttpRequestManager.GetManagementUrl(taxonomyList.ParentWeb.Url, HttpRequestManager.SPWebServiceManagementName.TaxonomyService)
                     End If
 
                     taxonomyServiceClientBTmr.Credentials = requestManager.Credentials

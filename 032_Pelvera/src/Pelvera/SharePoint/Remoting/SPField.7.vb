@@ -236,13 +236,13 @@ Partial Public Class SPField
                 If (sourceSharePointSiteSelected) Then
                     urlValue = SpecifiedField.ParentWeb.Url
                     taxonomyServiceProxy.Url = _
-                        HttpRequestManager.GetSharePointServiceUrl(SpecifiedField.ParentWeb.Url, _
-                                                                   HttpRequestManager.SharePointServiceID.TaxonomyService)
+                        HttpRequestManager.GetManagementUrl(SpecifiedField.ParentWeb.Url, _
+                                                                   HttpRequestManager.SPWebServiceManagementName.TaxonomyService)
                 Else
                     urlValue = RelatedList.ParentWeb.Url
                     taxonomyServiceProxy.Url = _
-                        HttpRequestManager.GetSharePointServiceUrl(RelatedList.ParentWeb.Url, _
-                                                                   HttpRequestManager.SharePointServiceID.TaxonomyService)
+                        HttpRequestManager.GetManagementUrl(RelatedList.ParentWeb.Url, _
+                                                                   HttpRequestManager.SPWebServiceManagementName.TaxonomyService)
                 End If
                 taxonomyServiceProxy.Credentials = RequestManager.Credentials
                 RequestManager.AssociateCredentialConfiguration(taxonomyServiceProxy, urlValue)
@@ -385,13 +385,13 @@ Partial Public Class SPField
                 If (sourceSharePointSiteSelected) Then
                     urlValue = SpecifiedField.ParentWeb.Url
                     taxonomyServiceProxy.Url = _
-                        HttpRequestManager.GetSharePointServiceUrl(SpecifiedField.ParentWeb.Url, _
-                                                                   HttpRequestManager.SharePointServiceID.TaxonomyService)
+                        HttpRequestManager.GetManagementUrl(SpecifiedField.ParentWeb.Url, _
+                                                                   HttpRequestManager.SPWebServiceManagementName.TaxonomyService)
                 Else
                     urlValue = RelatedList.ParentWeb.Url
                     taxonomyServiceProxy.Url = _
-                        HttpRequestManager.GetSharePointServiceUrl(RelatedList.ParentWeb.Url, _
-                                                                   HttpRequestManager.SharePointServiceID.TaxonomyService)
+                        HttpRequestManager.GetManagementUrl(RelatedList.ParentWeb.Url, _
+                                                                   HttpRequestManager.SPWebServiceManagementName.TaxonomyService)
                 End If
 
                 taxonomyServiceProxy.Credentials = RequestManager.Credentials
@@ -477,8 +477,8 @@ Partial Public Class SPField
             Try
                 taxonomyServiceProxy = New Taxonomywebservice()
                 taxonomyServiceProxy.Url = _
-                    HttpRequestManager.GetSharePointServiceUrl(RelatedList.ParentWeb.Url, _
-                                                               HttpRequestManager.SharePointServiceID.TaxonomyService)
+                    HttpRequestManager.GetManagementUrl(RelatedList.ParentWeb.Url, _
+                                                               HttpRequestManager.SPWebServiceManagementName.TaxonomyService)
                 taxonomyServiceProxy.Credentials = RequestManager.Credentials
                 RequestManager.AssociateCredentialConfiguration(taxonomyServiceProxy, RelatedList.ParentWeb.Url)
 

@@ -458,8 +458,8 @@ Partial Public Class SPField
             ' Any value other than Disabled or Enabled leaves the last stored value in place. A
             ' field with no parent list throws here.
             Select Case ParentList.FillInFieldAppend
-                Case FillInFieldAppendType.Disabled : m_AllowTaxonomyFillInChoice = False
-                Case FillInFieldAppendType.Enabled : m_AllowTaxonomyFillInChoice = True
+                Case FillInFieldAppendType.DoNotAddNewValues : m_AllowTaxonomyFillInChoice = False
+                Case FillInFieldAppendType.AlwaysAddNewValues : m_AllowTaxonomyFillInChoice = True
             End Select
             Return m_AllowTaxonomyFillInChoice
         End Get

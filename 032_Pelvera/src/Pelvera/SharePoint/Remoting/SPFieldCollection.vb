@@ -32,7 +32,7 @@ Namespace Pelvera.SharePoint.Remoting
             InnerList.Add(New SPField(_list, temp.FieldNode, temp.ContainingListNode))
         End Sub
 
-        Public ReadOnly Property ListGuid() As System.Guid
+        Public ReadOnly Property ListGuid() As System.Guid Implements RequestManagement.IFieldCollectRequest.ListGuid
             Get
                 ' Requires a list-mounted collection, because _list is Nothing in site mode.
                 Return _list.ID
@@ -124,7 +124,7 @@ Namespace Pelvera.SharePoint.Remoting
                             Dim method As New Schema.FieldCreateMethodSchema(id, createSchema)
                             descriptor.Methods.Add(method)
                         Catch ex As Exception
-                            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "AddRange", ex.Message)
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "AddRange", ex.Message)
                         Finally
                             ' The ID advances in Finally, so every source field keeps its
                             ' position-based ID even when its schema fails. For example, the third
@@ -140,7 +140,7 @@ Namespace Pelvera.SharePoint.Remoting
 #Enable Warning BC41999
                     End If
                 Catch ex As Exception
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "AddRange", ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "AddRange", ex.Message)
                 Finally
                     ' The descriptor is always emptied, whether or not the request succeeded.
                     descriptor.Methods.Clear()
@@ -170,7 +170,7 @@ Namespace Pelvera.SharePoint.Remoting
                             fieldSchema = New Schema.FieldUpdateMethodSchema(mth.ID, updateSchema)
                             updateDescriptor.Methods.Add(fieldSchema)
                         Catch ex As Exception
-                            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "AddRange", "Update new fields", ex.Message)
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "AddRange", "Update new fields", ex.Message)
                         Finally
                             source = Nothing
                             destination = Nothing
@@ -226,11 +226,11 @@ Namespace Pelvera.SharePoint.Remoting
                                 unavailableFields.Add(field)
                         End If
                     Catch ex As Exception
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "GetUnavailableFields", "Search", ex.Message)
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "GetUnavailableFields", "Search", ex.Message)
                     End Try
                 Next
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "GetUnavailableFields", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "GetUnavailableFields", ex.Message)
             End Try
             Return unavailableFields
         End Function
@@ -266,12 +266,12 @@ Namespace Pelvera.SharePoint.Remoting
                                 equivalentFieldBy = field : Exit For
                             End If
                         Catch ex As Exception
-                            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "GetEquivalentField", "Search", enteredName, enteredID, ex.Message)
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "GetEquivalentField", "Search", enteredName, enteredID, ex.Message)
                         End Try
                     Next
                 End If
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "GetEquivalentField", enteredName, enteredID, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPFieldCollection", "GetEquivalentField", enteredName, enteredID, ex.Message)
             End Try : Return equivalentFieldBy
         End Function
     End Class

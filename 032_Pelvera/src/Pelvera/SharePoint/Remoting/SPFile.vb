@@ -26,7 +26,7 @@ Partial Public Class SPFile
     Private m_MetadataProperties As System.Collections.Hashtable = Nothing
     Private m_Metadata As System.Collections.Specialized.NameValueCollection
     Private m_SysMetadata As System.Collections.Specialized.NameValueCollection
-    Private m_FileXMLNode As Xml.XmlElement
+    Private m_FileXMLNode As System.Xml.XmlElement
     Private m_TimeCreated As Date = Date.MinValue
     Private m_TimeLastModified As Date = Date.MinValue
     Private m_MetadataSize As String = String.Empty
@@ -51,7 +51,7 @@ Partial Public Class SPFile
     Private m_LinkUrl As String = Nothing
     Private m_AproverComments As String = Nothing
     Private m_ID As Integer = 0
-    Private m_WebPartsESXNode As Xml.XmlNode = Nothing
+    Private m_WebPartsESXNode As System.Xml.XmlNode = Nothing
     Private m_HasWebParts As Boolean = False
     Private mWebParts As SPWebPartCollection = Nothing
     Private m_WebPartZones As List(Of WebPartZoneDetails)
@@ -125,7 +125,7 @@ Partial Public Class SPFile
     ''' <summary>
     ''' Title and Url come from the node and stay empty if it lacks them.
     ''' </summary>
-    Friend Sub New(ByVal fileNode As Xml.XmlElement, ByVal parentFolder As SPFolder, ByVal containingList As SPList)
+    Friend Sub New(ByVal fileNode As System.Xml.XmlElement, ByVal parentFolder As SPFolder, ByVal containingList As SPList)
         InitStatuses()
         m_ParentFolder = parentFolder
         m_ContainingList = containingList
@@ -227,7 +227,7 @@ Partial Public Class SPFile
             ' When no folder was passed in, one is built from the directory part of m_Url, with an
             ' empty name and no parent.
             If m_ParentFolder Is Nothing Then
-                Dim folderRelativeUrl As String = HttpRequestManager.GetParentDirectoryURL(m_Url)
+                Dim folderRelativeUrl As String = HttpRequestManager.GetRelativeTreeLocation(m_Url)
                 m_ParentFolder = New SPFolder(String.Empty, folderRelativeUrl, Nothing, Me.ContainingList)
             End If
             Return m_ParentFolder
@@ -256,7 +256,7 @@ Partial Public Class SPFile
             Dim webUrl As String = ParentWeb.Url
             Dim listRelUrl As String = ContainingList.ServerRelativeUrl
             'Check for Root Sites
-            If webUrl.EndsWith(listRelUrl, True, Globalization.CultureInfo.InvariantCulture) Then
+            If webUrl.EndsWith(listRelUrl, True, System.Globalization.CultureInfo.InvariantCulture) Then
                 Return webUrl.Remove(webUrl.LastIndexOf(listRelUrl, StringComparison.InvariantCultureIgnoreCase)) & m_Url
             Else
                 Return webUrl & m_Url
@@ -358,8 +358,8 @@ Partial Public Class SPFile
                         If ((ParentWeb.Version.Family = SPVersionFamily.SharePoint2003) AndAlso (htUserInfo.ContainsKey("Created_x0020_Date"))) Then
                             Date.TryParse(htUserInfo.Item("Created_x0020_Date"), System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AdjustToUniversal Or System.Globalization.DateTimeStyles.AssumeUniversal, m_TimeCreated)
                         ElseIf htUserInfo.ContainsKey("Created") Then
-                            Dim language = New Globalization.CultureInfo(Me.ContainingList.Locale, False)
-                            Date.TryParse(htUserInfo.Item("Created"), language, Globalization.DateTimeStyles.None, m_TimeCreated)
+                            Dim language = New System.Globalization.CultureInfo(Me.ContainingList.Locale, False)
+                            Date.TryParse(htUserInfo.Item("Created"), language, System.Globalization.DateTimeStyles.None, m_TimeCreated)
                         End If
                     End If
 
@@ -385,8 +385,8 @@ Partial Public Class SPFile
                         If ((ParentWeb.Version.Family = SPVersionFamily.SharePoint2003) AndAlso (htUserInfo.ContainsKey("Last_x0020_Modified"))) Then
                             Date.TryParse(htUserInfo.Item("Last_x0020_Modified"), System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AdjustToUniversal Or System.Globalization.DateTimeStyles.AssumeUniversal, m_TimeLastModified)
                         ElseIf htUserInfo.ContainsKey("Modified") Then
-                            Dim language = New Globalization.CultureInfo(Me.ContainingList.Locale, False)
-                            Date.TryParse(htUserInfo.Item("Modified"), language, Globalization.DateTimeStyles.None, m_TimeLastModified)
+                            Dim language = New System.Globalization.CultureInfo(Me.ContainingList.Locale, False)
+                            Date.TryParse(htUserInfo.Item("Modified"), language, System.Globalization.DateTimeStyles.None, m_TimeLastModified)
                         End If
                     End If
 
@@ -817,7 +817,7 @@ Partial Public Class SPFile
         Me.ParentWeb.RequestManager.ServerRelativeURL = Me.Url.Remove(Me.Url.LastIndexOf("/"))
         ' Single quotes are doubled for the REST string literal, so "a'b.docx" becomes
         ' "a''b.docx". overwrite=true replaces a file of the same name.
-        Dim webUrl As String = HttpRequestManager.GetFormattedURL(Me.ContainingList.ParentWeb.Url, HttpRequestManager.MethodType.GetFolderByRelativeURL) + "/files/add(url='" & Me.Name.Replace("'", "''") & "',overwrite=true)"
+        Dim webUrl As String = HttpRequestManager.GetManagementUrl(Me.ContainingList.ParentWeb.Url, HttpRequestManager.SPWebServiceManagementName.GetFolderByRelativeURL) + "/files/add(url='" & Me.Name.Replace("'", "''") & "',overwrite=true)"
         Using memstream As New IO.MemoryStream
             ' The whole content is copied into memory from the stream's current position. Memory
             ' use grows with file size, and the caller must position the stream at the start.
@@ -864,7 +864,7 @@ Partial Public Class SPFile
                 methodObj.Field.Add(New XFieldListItem("ID", Me.ID.ToString))
                 'Bug 20862
                 methodObj.Field.Add(New XFieldListItem("FileRef", Me.AbsoluteUrl))
-                Dim nodeSoapResponse As Xml.XmlElement = Me.ParentWeb.RequestManager.Soap.UpdateListItems(Me.ParentWeb.Url, String.Empty, Me.ContainingList.ID.ToString, String.Empty, methodObj)
+                Dim nodeSoapResponse As System.Xml.XmlElement = Me.ParentWeb.RequestManager.Soap.UpdateListItems(Me.ParentWeb.Url, String.Empty, Me.ContainingList.ID.ToString, String.Empty, methodObj)
 
                 ' Success means the response's first child has no ErrorText element. The status
                 ' goes back to NotVerified so the next Properties read reloads.
@@ -1039,7 +1039,7 @@ Partial Public Class SPFile
             If objXMethodListItem.Field.Count >= 1 Then
 
                 Try
-                    Dim retNode As Xml.XmlElement
+                    Dim retNode As System.Xml.XmlElement
                     'Bug 35232
                     Dim folderRelativeUrl As String = Me.ParentFolder.FolderUrl
                     ' When the parent folder is the list root, the list's original server-relative
@@ -1439,7 +1439,7 @@ Partial Public Class SPFile
         Dim referencedMappedList As SPList = Nothing
         Dim value As Boolean = True
         finalXML = String.Empty
-        Dim wpDoc As New Xml.XmlDocument
+        Dim wpDoc As New System.Xml.XmlDocument
         ' LoadXml runs outside the Try, so malformed XML throws to the caller. Errors inside the
         ' Try are logged with the return value left True, and finalXML stays empty if the error
         ' comes before the last step.
@@ -1933,7 +1933,7 @@ Partial Public Class SPFile
         Dim referencedMappedList As SPList = Nothing
         Dim webPartService As Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService = Nothing
         Dim cloneWebPartService As Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService = Nothing
-        Dim webPartEsx As Xml.XmlNode = Nothing
+        Dim webPartEsx As System.Xml.XmlNode = Nothing
         Dim flgSuccess As Boolean = True
         Dim strWebPartXML As String = String.Empty
         Dim strMessage As String = String.Empty
@@ -1955,9 +1955,9 @@ Partial Public Class SPFile
         Try
             ' The source page is read with the source site's credentials, and the target page is
             ' written with this site's.
-            webPartService = New Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService() With {.Url = HttpRequestManager.GetFormattedURL(sourceFile.ParentWeb.Url, HttpRequestManager.MethodType.WebPart), .Credentials = sourceFile.RequestManager.Credentials}
+            webPartService = New Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService() With {.Url = HttpRequestManager.GetManagementUrl(sourceFile.ParentWeb.Url, HttpRequestManager.SPWebServiceManagementName.WebPart), .Credentials = sourceFile.RequestManager.Credentials}
             sourceFile.RequestManager.AssociateCredentialConfiguration(webPartService, sourceFile.ParentWeb.Url)
-            cloneWebPartService = New Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService() With {.Url = HttpRequestManager.GetFormattedURL(Me.ParentWeb.Url, HttpRequestManager.MethodType.WebPart), .Credentials = Me.RequestManager.Credentials}
+            cloneWebPartService = New Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService() With {.Url = HttpRequestManager.GetManagementUrl(Me.ParentWeb.Url, HttpRequestManager.SPWebServiceManagementName.WebPart), .Credentials = Me.RequestManager.Credentials}
             Me.RequestManager.AssociateCredentialConfiguration(cloneWebPartService, Me.ParentWeb.Url)
 
             ' A source without loaded web parts leaves this Nothing. The loop then throws, and the
@@ -1999,7 +1999,7 @@ Partial Public Class SPFile
                 Else
                     strWebPartXML = webPartService.GetWebPart(sourceFile.AbsoluteUrl, New Guid(webPartId), Pelvera.SharePoint.Remoting.WebPartPagesManagement.Storage.Shared)
                 End If
-                Dim webpartXMLDoc As New Xml.XmlDocument
+                Dim webpartXMLDoc As New System.Xml.XmlDocument
                 webpartXMLDoc.LoadXml(strWebPartXML)
                 If (Not webpartXMLDoc.DocumentElement("ListName") Is Nothing AndAlso Not webpartXMLDoc.DocumentElement("ListName").InnerText Is Nothing) Then
                     referencedList = sourceFile.ParentWeb.Lists(New Guid(webpartXMLDoc.DocumentElement("ListName").InnerText))

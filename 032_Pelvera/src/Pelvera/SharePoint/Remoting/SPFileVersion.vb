@@ -381,7 +381,7 @@ Namespace Pelvera.SharePoint.Remoting
             m_created = fileVersion.Created
             m_checkInComment = fileVersion.CheckInComment
             ' For SharePoint 2007 and earlier the size stays 0 from Init.
-            If (Me.File.ContainingList.ParentWeb.Version.Family > SharePointVersion.SharePoint2007) Then
+            If (Me.File.ContainingList.ParentWeb.Version.Family > SPVersionFamily.SharePoint2007) Then
                 m_size = fileVersion.Size
             End If
             m_authorID = fileVersion.CreatedBy.Id

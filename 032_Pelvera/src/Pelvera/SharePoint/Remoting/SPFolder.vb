@@ -192,7 +192,7 @@ Namespace Pelvera.SharePoint.Remoting
                 ' therefore takes the list title as its name, and its constructor queries the
                 ' server on this first read.
                 If _ParentFolder Is Nothing Then
-                    Dim tmpUrl As String = HttpRequestManager.GetParentUrl(FolderUrl)
+                    Dim tmpUrl As String = HttpRequestManager.GetRelativeTreeLocation(FolderUrl)
                     _ParentFolder = New SPFolder(String.Empty, tmpUrl, Nothing, ContainingList)
                 End If
                 Return _ParentFolder
@@ -333,7 +333,7 @@ Namespace Pelvera.SharePoint.Remoting
                 ' _FolderUrl is appended. Example: a web URL ending in "/site/Docs", list URL
                 ' "/site/Docs" and _FolderUrl "/site/Docs/X" give the web URL's leading part plus
                 ' "/site/Docs/X".
-                If strWebUrl.EndsWith(strListUrl, True, Globalization.CultureInfo.InvariantCulture) Then
+                If strWebUrl.EndsWith(strListUrl, True, System.Globalization.CultureInfo.InvariantCulture) Then
                     Return strWebUrl.Remove(strWebUrl.LastIndexOf(strListUrl, StringComparison.InvariantCultureIgnoreCase)) & _FolderUrl
                 Else
                     Return strWebUrl & _FolderUrl
@@ -403,11 +403,11 @@ Namespace Pelvera.SharePoint.Remoting
                             ' value that fails to parse leaves MinValue, so the next read tries
                             ' again.
                             If ParentWeb.Version.Family = SPVersionFamily.SharePoint2003 AndAlso hashP.ContainsKey("Created_x0020_Date") Then
-                                DateTime.TryParse(CStr(hashP("Created_x0020_Date")), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AssumeUniversal Or Globalization.DateTimeStyles.AdjustToUniversal, _CreatedDate)
+                                DateTime.TryParse(CStr(hashP("Created_x0020_Date")), System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AssumeUniversal Or System.Globalization.DateTimeStyles.AdjustToUniversal, _CreatedDate)
 
                             ElseIf hashP.ContainsKey("Created") Then
-                                Dim cultureInfo As New Globalization.CultureInfo(Me.ContainingList.Locale, False)
-                                DateTime.TryParse(CStr(hashP.Item("Created")), cultureInfo, Globalization.DateTimeStyles.None, _CreatedDate)
+                                Dim cultureInfo As New System.Globalization.CultureInfo(Me.ContainingList.Locale, False)
+                                DateTime.TryParse(CStr(hashP.Item("Created")), cultureInfo, System.Globalization.DateTimeStyles.None, _CreatedDate)
                             End If
                         End If
                     Catch ex As Exception
@@ -436,11 +436,11 @@ Namespace Pelvera.SharePoint.Remoting
                         If Not hashP Is Nothing Then
                             ' Same rules as TimeCreated, using Last_x0020_Modified and Modified.
                             If ParentWeb.Version.Family = SPVersionFamily.SharePoint2003 AndAlso hashP.ContainsKey("Last_x0020_Modified") Then
-                                DateTime.TryParse(CStr(hashP("Last_x0020_Modified")), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AssumeUniversal Or Globalization.DateTimeStyles.AdjustToUniversal, _ModifiedDate)
+                                DateTime.TryParse(CStr(hashP("Last_x0020_Modified")), System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AssumeUniversal Or System.Globalization.DateTimeStyles.AdjustToUniversal, _ModifiedDate)
 
                             ElseIf hashP.ContainsKey("Modified") Then
-                                Dim cultureInfo As New Globalization.CultureInfo(Me.ContainingList.Locale, False)
-                                DateTime.TryParse(CStr(hashP.Item("Modified")), cultureInfo, Globalization.DateTimeStyles.None, _ModifiedDate)
+                                Dim cultureInfo As New System.Globalization.CultureInfo(Me.ContainingList.Locale, False)
+                                DateTime.TryParse(CStr(hashP.Item("Modified")), cultureInfo, System.Globalization.DateTimeStyles.None, _ModifiedDate)
                             End If
                         End If
 
@@ -653,7 +653,7 @@ Namespace Pelvera.SharePoint.Remoting
                                 If ParentWeb.Version.Family > SPVersionFamily.SharePoint2007 Then
                                     DateTime.TryParse(CStr(hashP("DiscussionLastUpdated")), _discussionLastUpdated)
                                 Else
-                                    DateTime.TryParse(CStr(hashP("DiscussionLastUpdated")), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AssumeUniversal Or Globalization.DateTimeStyles.AdjustToUniversal, _discussionLastUpdated)
+                                    DateTime.TryParse(CStr(hashP("DiscussionLastUpdated")), System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AssumeUniversal Or System.Globalization.DateTimeStyles.AdjustToUniversal, _discussionLastUpdated)
                                 End If
                             End If
                         End If
@@ -918,7 +918,7 @@ Namespace Pelvera.SharePoint.Remoting
                                     Try
 
                                         If Not strValue Is Nothing Then
-                                            Dim mfi As New Globalization.CultureInfo(Me.ContainingList.Locale)
+                                            Dim mfi As New System.Globalization.CultureInfo(Me.ContainingList.Locale)
                                             Dim df As Date = DateTime.Parse(strValue)
                                             strValue = df.ToString(mfi.DateTimeFormat)
                                         Else
@@ -1267,13 +1267,13 @@ Namespace Pelvera.SharePoint.Remoting
                 ' GetRpcInternalName. Later versions keep the name. Set replaces any earlier
                 ' pending value for the key.
                 If ParentWeb.RequestManager.VersionFamily < SPVersionFamily.SharePoint2010 Then
-                    If String.Compare("Title", columnInternalName, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    If String.Compare("Title", columnInternalName, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         columnInternalName = "vti_title"
-                    ElseIf String.Compare("Description", columnInternalName, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    ElseIf String.Compare("Description", columnInternalName, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         columnInternalName = "vti_description"
-                    ElseIf String.Compare("ImageCreateDate", columnInternalName, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    ElseIf String.Compare("ImageCreateDate", columnInternalName, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         columnInternalName = "vti_imgdate"
-                    ElseIf String.Compare("Expiration_x0020_Date", columnInternalName, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    ElseIf String.Compare("Expiration_x0020_Date", columnInternalName, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         columnInternalName = "vti_expiredate"
                     ElseIf ParentWeb.RequestManager.VersionFamily < SPVersionFamily.SharePoint2010 Then
                         columnInternalName = Pelvera.Windows.Application.Text.RpcText.GetRpcInternalName(columnInternalName)
@@ -1294,13 +1294,13 @@ Namespace Pelvera.SharePoint.Remoting
                 End If
 
                 If ParentWeb.RequestManager.VersionFamily < SPVersionFamily.SharePoint2010 Then
-                    If String.Compare("Title", columnInternalName, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    If String.Compare("Title", columnInternalName, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         columnInternalName = "vti_title"
-                    ElseIf String.Compare("Description", columnInternalName, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    ElseIf String.Compare("Description", columnInternalName, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         columnInternalName = "vti_description"
-                    ElseIf String.Compare("ImageCreateDate", columnInternalName, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    ElseIf String.Compare("ImageCreateDate", columnInternalName, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         columnInternalName = "vti_imgdate"
-                    ElseIf String.Compare("Expiration_x0020_Date", columnInternalName, True, Globalization.CultureInfo.InvariantCulture) = 0 Then
+                    ElseIf String.Compare("Expiration_x0020_Date", columnInternalName, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         columnInternalName = "vti_expiredate"
                     End If
                 End If
@@ -1658,7 +1658,7 @@ Namespace Pelvera.SharePoint.Remoting
 
         Public Function GetRemoteObjectByReference(ByVal query As String, ByRef [type] As RemoteObjectType, ByVal viewScope As SPViewScope) As Object
             Dim errorMessage As String
-            Dim urlInfo As SPField.UrlReference
+            Dim urlInfo As RelativeUrlDetails
             Dim fsObjType As String
             Dim listService As ListManagement.Lists = Nothing
             errorMessage = String.Empty

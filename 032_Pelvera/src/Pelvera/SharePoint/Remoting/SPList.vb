@@ -959,7 +959,7 @@ Partial Public Class SPList
         Try
             If ParentWeb.Version.Family < SPVersionFamily.SharePoint2010 Then
                 m_form = New Forms
-                m_form.Url = HttpRequestManager.GetServiceUrl(ParentWeb.Url, HttpRequestManager.ServiceType.Forms)
+                m_form.Url = HttpRequestManager.GetManagementUrl(ParentWeb.Url, HttpRequestManager.SPWebServiceManagementName.Forms)
                 m_form.Credentials = RequestManager.Credentials
                 RequestManager.AssociateCredentialConfiguration(m_form, ParentWeb.Url)
                 Dim FormsXml As XmlNode = m_form.GetFormCollection(Title)
@@ -1004,11 +1004,11 @@ Partial Public Class SPList
             ' destination service writes them with this list's web credentials, so the two sites
             ' may use different accounts.
             webPartManager = New WebPartPagesWebService
-            webPartManager.Url = HttpRequestManager.GetServiceUrl(sourceWeb.Url, HttpRequestManager.ServiceType.WebPart)
+            webPartManager.Url = HttpRequestManager.GetManagementUrl(sourceWeb.Url, HttpRequestManager.SPWebServiceManagementName.WebPart)
             webPartManager.Credentials = sourceWeb.RequestManager.Credentials
             sourceWeb.RequestManager.AssociateCredentialConfiguration(webPartManager, sourceWeb.Url)
             destWebPartManager = New WebPartPagesWebService
-            destWebPartManager.Url = HttpRequestManager.GetServiceUrl(ParentWeb.Url, HttpRequestManager.ServiceType.WebPart)
+            destWebPartManager.Url = HttpRequestManager.GetManagementUrl(ParentWeb.Url, HttpRequestManager.SPWebServiceManagementName.WebPart)
             destWebPartManager.Credentials = RequestManager.Credentials
             RequestManager.AssociateCredentialConfiguration(destWebPartManager, ParentWeb.Url)
             For Each p_webPart As XmlNode In webPartCollection
@@ -1384,8 +1384,8 @@ Partial Public Class SPList
     Public Function GetItemByReference(ByVal [field] As SPField, ByVal value As String) As SPListItem
         Try
             Dim s As String = String.Empty
-            Dim l As List(Of SPField.LookupReference) = [field].ParseLookupValue(value, String.Empty, s)
-            Dim reference As SPField.LookupReference = l(0)
+            Dim l As List(Of RelativeUrlDetails) = [field].GetRelativeUrlForColumnValue(value, String.Empty, s)
+            Dim reference As RelativeUrlDetails = l(0)
 
             If String.IsNullOrEmpty(s) And Not String.IsNullOrEmpty(reference.RelativeUrl) Then
                 Dim itemName As String = reference.RelativeUrl.Substring(reference.RelativeUrl.LastIndexOf("/") + 1S)

@@ -109,7 +109,7 @@ Namespace Pelvera.SharePoint.Remoting
             End Get
         End Property
 
-        Public ReadOnly Property Query As String
+        Public ReadOnly Property Query As String Implements IListCollectQueryRequest.Query
             Get
                 Return _query
             End Get

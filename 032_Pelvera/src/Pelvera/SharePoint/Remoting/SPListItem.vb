@@ -276,7 +276,7 @@ Namespace Pelvera.SharePoint.Remoting
             Get
                 If (_parentFolder Is Nothing) Then
                     Dim FolderUrl As String
-                    FolderUrl = HttpRequestManager.ir(_url)
+                    FolderUrl = HttpRequestManager.GetRelativeTreeLocation(_url)
                     _parentFolder = New SPFolder(String.Empty, FolderUrl, Nothing, Me.ContainingList)
                 End If
 
@@ -488,10 +488,10 @@ Namespace Pelvera.SharePoint.Remoting
                                 ' 2003 values are read with the invariant culture and treated as
                                 ' UTC. Later ones use the list's locale and come back with Kind
                                 ' Unspecified.
-                                DateTime.TryParse(CStr(itemProperties.Item("Created_x0020_Date")), Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AdjustToUniversal Or Globalization.DateTimeStyles.AssumeUniversal, _timeCreated)
+                                DateTime.TryParse(CStr(itemProperties.Item("Created_x0020_Date")), System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AdjustToUniversal Or System.Globalization.DateTimeStyles.AssumeUniversal, _timeCreated)
                             ElseIf itemProperties.ContainsKey("Created") Then
                                 Dim culture As New System.Globalization.CultureInfo(Me.ContainingList.Locale, False)
-                                DateTime.TryParse(CStr(itemProperties.Item("Created")), culture, Globalization.DateTimeStyles.None, _timeCreated)
+                                DateTime.TryParse(CStr(itemProperties.Item("Created")), culture, System.Globalization.DateTimeStyles.None, _timeCreated)
                             End If
                         End If
 
@@ -517,10 +517,10 @@ Namespace Pelvera.SharePoint.Remoting
                         itemProperties = Me.ListItemProperties()
                         If itemProperties IsNot Nothing Then
                             If (Me.ParentWeb.Version.Family = SPVersionFamily.SharePoint2003) AndAlso itemProperties.ContainsKey("Last_x0020_Modified") Then
-                                DateTime.TryParse(CStr(itemProperties.Item("Last_x0020_Modified")), Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AdjustToUniversal Or Globalization.DateTimeStyles.AssumeUniversal, _timeModified)
+                                DateTime.TryParse(CStr(itemProperties.Item("Last_x0020_Modified")), System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AdjustToUniversal Or System.Globalization.DateTimeStyles.AssumeUniversal, _timeModified)
                             ElseIf itemProperties.ContainsKey("Modified") Then
                                 Dim culture As New System.Globalization.CultureInfo(Me.ContainingList.Locale, False)
-                                DateTime.TryParse(CStr(itemProperties.Item("Modified")), culture, Globalization.DateTimeStyles.None, _timeModified)
+                                DateTime.TryParse(CStr(itemProperties.Item("Modified")), culture, System.Globalization.DateTimeStyles.None, _timeModified)
                             End If
                         End If
 
@@ -1477,9 +1477,9 @@ check_loop:
             Dim method As Pelvera.SharePoint.Remoting.Schema.XMethodListItem = New Remoting.Schema.XMethodListItem
             Dim result As Boolean = True
             Dim errorMessage As String = String.Empty
-            Dim culture As Globalization.CultureInfo
+            Dim culture As System.Globalization.CultureInfo
             If ContainingList.ParentWeb.IsRequestExecutorHandleAvailable Then
-                culture = New Globalization.CultureInfo(Me.ContainingList.Locale, False)
+                culture = New System.Globalization.CultureInfo(Me.ContainingList.Locale, False)
                 ' Exists contacts the server before the ID is checked.
                 If Me.Exists AndAlso Me.ID > 0 Then
                     Return Me.ParentWeb.RequestManager.CSOM.D9k1V(Me.ParentWeb, Me.ContainingList, Me.ID, _metadata, _dateTimeKinds, _versionString)

@@ -185,7 +185,7 @@ Public Class SPListItemVersionCollection
         objWeb = parentItem.ParentWeb
         webUrl = objWeb.Url
         ' This runs outside the Try, so a missing ID value throws to the caller.
-        listitemID = parentItem.Item("ID").ToString()
+        listitemID = parentItem.IncrValue("ID").ToString()
         itemTargetList = parentItem.ContainingList
         listGuid = itemTargetList.ID
         ' Each call starts a new list, so metadata from an earlier call is discarded.
@@ -204,7 +204,7 @@ Public Class SPListItemVersionCollection
                                                                  Dim field As SPField = CType(ofield, SPField)
                                                                  Dim _requestCulture As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
                                                                  Dim requestManager As SoapRequestManager = Nothing
-                                                                 Dim result As Xml.XmlElement = Nothing
+                                                                 Dim result As System.Xml.XmlElement = Nothing
                                                                  Dim soapFieldName As String = String.Empty
                                                                  requestManager = parentItem.ParentWeb.RequestManager.Soap
                                                                  ' An invalid list locale throws here, outside the
@@ -260,7 +260,7 @@ Public Class SPListItemVersionCollection
     ''' <param name="objNode"></param>
     ''' <param name="field"></param>
     ''' <remarks></remarks>
-    Private Sub LoadFieldVersion(ByVal strNodeName As String, ByVal objNode As Xml.XmlElement, ByVal field As SPField)
+    Private Sub LoadFieldVersion(ByVal strNodeName As String, ByVal objNode As System.Xml.XmlElement, ByVal field As SPField)
 
         Dim strFieldValue As String
         Dim dtImportTime As DateTime
@@ -272,7 +272,7 @@ Public Class SPListItemVersionCollection
             ' "3", "2" and "1" in document order.
             IVCount = objNode.ChildNodes.Count
 
-            For Each IVNode As Xml.XmlElement In objNode.ChildNodes
+            For Each IVNode As System.Xml.XmlElement In objNode.ChildNodes
                 Dim fieldValue As String
                 Try
                     ' The Modified value becomes the entry's date. GetFieldValueEx matches this

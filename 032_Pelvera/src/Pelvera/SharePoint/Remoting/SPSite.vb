@@ -21,7 +21,7 @@ Public Class SPSite
         Dim service As Webs = Nothing
         Try
             service = New Webs()
-            service.Url = HttpRequestManager.GetServiceUrl(pageUrl, HttpRequestManager.ServiceType.Web)
+            service.Url = HttpRequestManager.GetManagementUrl(pageUrl, HttpRequestManager.SPWebServiceManagementName.Web)
             service.Credentials = manager.Credentials
             manager.AssociateCredentialConfiguration(service, pageUrl)
             Return service.WebUrlFromPageUrl(pageUrl)
@@ -47,7 +47,7 @@ Public Class SPSite
         Try
 
             siteDataService = New SiteData()
-            siteDataService.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.ServiceType.SiteData)
+            siteDataService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.SiteData)
             siteDataService.Credentials = manager.Credentials
             manager.AssociateCredentialConfiguration(siteDataService, webUrl)
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPSite", "GetTopSiteUrl1", webUrl)
@@ -77,7 +77,7 @@ Public Class SPSite
 
         Try
             siteDataService = New SiteData()
-            siteDataService.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.ServiceType.SiteData)
+            siteDataService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.SiteData)
             siteDataService.Credentials = manager.Credentials
             manager.AssociateCredentialConfiguration(siteDataService, webUrl)
             Dim webLink As String = String.Empty
@@ -124,7 +124,7 @@ Public Class SPSite
 
         Try
             siteService = New Sites()
-            siteService.Url = HttpRequestManager.GetServiceUrl(topWebUrl, HttpRequestManager.ServiceType.Site)
+            siteService.Url = HttpRequestManager.GetManagementUrl(topWebUrl, HttpRequestManager.SPWebServiceManagementName.Site)
             siteService.Credentials = manager.Credentials
             manager.AssociateCredentialConfiguration(siteService, topWebUrl)
             ' Templates are requested for locale ID 1033 (English, United States); the array is
@@ -158,7 +158,7 @@ Public Class SPSite
             Dim areaService As AreaService = Nothing
             Try
                 areaService = New AreaService()
-                areaService.Url = HttpRequestManager.GetServiceUrl(topWebUrl, HttpRequestManager.ServiceType.Area)
+                areaService.Url = HttpRequestManager.GetManagementUrl(topWebUrl, HttpRequestManager.SPWebServiceManagementName.Area)
                 areaService.Credentials = manager.Credentials
                 manager.AssociateCredentialConfiguration(areaService, topWebUrl)
                 Dim homeId As Guid = areaService.GetHomeAreaID()

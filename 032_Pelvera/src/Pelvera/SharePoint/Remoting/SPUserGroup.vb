@@ -209,7 +209,7 @@ Partial Public Class SPUserGroup
                 _RoleDefinitions = GetAssociatedRoles(_Name)
             End If
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUsereGroup", "LoadGroupDetails", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUsereGroup", "LoadGroupDetails", ex.Message)
         End Try
     End Sub
 
@@ -225,7 +225,7 @@ Partial Public Class SPUserGroup
             Dim message As String = String.Empty
             Try
                 requestResult = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                requestResult.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetServiceUrl(_ParentWeb.Url, Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.ServiceName.UserGroup)
+                requestResult.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetManagementUrl(_ParentWeb.Url, Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 requestResult.Credentials = _ParentWeb.RequestManager.Credentials
                 _ParentWeb.RequestManager.AssociateCredentialConfiguration(requestResult, _ParentWeb.Url)
                 result = requestResult.GetUserCollectionFromGroup(GroupName)
@@ -244,7 +244,7 @@ Partial Public Class SPUserGroup
                 End If
             Catch ex As Exception
                 message = "Could not load user and group collection [" & Me._ParentWeb.Url & "]"
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "GetGroupMembers", message, GroupName, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "GetGroupMembers", message, GroupName, ex.Message)
             Finally
                 ' The proxy is disposed whether the request succeeds or fails.
                 If Not requestResult Is Nothing Then
@@ -254,7 +254,7 @@ Partial Public Class SPUserGroup
             End Try
             usrColl = _SharePointUserCollection
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "GetGroupMembers", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "GetGroupMembers", ex.Message)
         Finally
 
         End Try
@@ -289,7 +289,7 @@ Partial Public Class SPUserGroup
                             Exit For
                         End If
                     Catch ex As Exception
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", " GetAssociatedRole- CSOM", ex.Message, _Name)
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", " GetAssociatedRole- CSOM", ex.Message, _Name)
                     End Try
                 Next
                 rdColl = _RoleDefinitions
@@ -301,7 +301,7 @@ Partial Public Class SPUserGroup
                 Dim message As String = String.Empty
                 Try
                     proxy = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                    proxy.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetServiceUrl(_ParentWeb.Url, Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.ServiceName.UserGroup)
+                    proxy.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetManagementUrl(_ParentWeb.Url, Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.SPWebServiceManagementName.UserGroup)
                     proxy.Credentials = _ParentWeb.RequestManager.Credentials
                     _ParentWeb.RequestManager.AssociateCredentialConfiguration(proxy, _ParentWeb.Url)
                     result = proxy.GetRoleCollectionFromGroup(groupName)
@@ -320,7 +320,7 @@ Partial Public Class SPUserGroup
                     End If
                 Catch ex As Exception
                     message = "Could not load associated roles for group [" & groupName & "]"
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "GetAssociatedRoles", message, ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "GetAssociatedRoles", message, ex.Message)
                 Finally
                     If Not proxy Is Nothing Then
                         proxy.Dispose()
@@ -329,7 +329,7 @@ Partial Public Class SPUserGroup
                 End Try
                 rdColl = _RoleDefinitions
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "GetAssociatedRoles", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "GetAssociatedRoles", ex.Message)
             Finally
 
             End Try

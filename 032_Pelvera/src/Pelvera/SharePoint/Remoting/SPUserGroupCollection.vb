@@ -108,7 +108,7 @@ Namespace Pelvera.SharePoint.Remoting
                         groupManager = New UserGroupManagement.UserGroup()
                         ' Every call uses the parent web's request-manager credentials, so it runs
                         ' as the same identity as the web.
-                        groupManager.Url = HttpRequestManager.GetWebServiceUrl(parentWebReference.Url, HttpRequestManager.WebServiceType.UserGroup)
+                        groupManager.Url = HttpRequestManager.GetManagementUrl(parentWebReference.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                         groupManager.Credentials = parentWebReference.RequestManager.Credentials
 
                         parentWebReference.RequestManager.AssociateCredentialConfiguration(groupManager, parentWebReference.Url)
@@ -118,7 +118,7 @@ Namespace Pelvera.SharePoint.Remoting
                     Catch ex As Exception
                         errorMessage = "Could not add the Group [" + [group].Name + "] " + ex.Message
 
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddGroup", errorMessage)
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddGroup", errorMessage)
                     Finally
 
                         ' Roles and members are attached only when AddGroup succeeded. They reuse
@@ -141,7 +141,7 @@ Namespace Pelvera.SharePoint.Remoting
                     End Try
                 Catch ex As Exception
 
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "AddUser", ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "AddUser", ex.Message)
                 End Try
             End If
 
@@ -157,7 +157,7 @@ Namespace Pelvera.SharePoint.Remoting
                 errorMessage = String.Empty
                 Try
                     groupManager = New UserGroupManagement.UserGroup()
-                    groupManager.Url = HttpRequestManager.GetWebServiceUrl(parentWebReference.Url, HttpRequestManager.WebServiceType.UserGroup)
+                    groupManager.Url = HttpRequestManager.GetManagementUrl(parentWebReference.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                     groupManager.Credentials = parentWebReference.RequestManager.Credentials
 
                     parentWebReference.RequestManager.AssociateCredentialConfiguration(groupManager, parentWebReference.Url)
@@ -168,7 +168,7 @@ Namespace Pelvera.SharePoint.Remoting
                     groupUpdated = True
                 Catch ex As Exception
                     errorMessage = "Could not update the Group [" + groupName + "] " + ex.Message
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "UpdateGroup", errorMessage)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "UpdateGroup", errorMessage)
                 Finally
 
                     If groupManager IsNot Nothing Then
@@ -179,7 +179,7 @@ Namespace Pelvera.SharePoint.Remoting
                 End Try
             Catch ex As Exception
 
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "AddUser", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", "AddUser", ex.Message)
             End Try
 
             Return groupUpdated
@@ -205,7 +205,7 @@ Namespace Pelvera.SharePoint.Remoting
                         End If
                     End If
 
-                    userManager.Url = HttpRequestManager.GetWebServiceUrl(url, HttpRequestManager.WebServiceType.UserGroup)
+                    userManager.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                     userManager.Credentials = parentWebReference.RequestManager.Credentials
 
                     parentWebReference.RequestManager.AssociateCredentialConfiguration(userManager, url)
@@ -223,13 +223,13 @@ Namespace Pelvera.SharePoint.Remoting
                     Catch roleEx As Exception
 
                         errorMessage = "Could not associate role to the Group [" + groupName + "] and role [" + associatedRole.Name + " ]"
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedRolesToGroup", errorMessage, roleEx.Message)
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedRolesToGroup", errorMessage, roleEx.Message)
                     End Try
                 Next
             Catch ex As Exception
 
                 errorMessage = "Could not associate role to the Group [" + groupName + "]"
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedRolesToGroup", errorMessage, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedRolesToGroup", errorMessage, ex.Message)
             End Try
         End Sub
 
@@ -244,7 +244,7 @@ Namespace Pelvera.SharePoint.Remoting
                 If userManager Is Nothing Then
 
                     userManager = New UserGroupManagement.UserGroup()
-                    userManager.Url = HttpRequestManager.GetWebServiceUrl(parentWebReference.Url, HttpRequestManager.WebServiceType.UserGroup)
+                    userManager.Url = HttpRequestManager.GetManagementUrl(parentWebReference.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                     userManager.Credentials = parentWebReference.RequestManager.Credentials
 
                     parentWebReference.RequestManager.AssociateCredentialConfiguration(userManager, parentWebReference.Url)
@@ -284,19 +284,19 @@ Namespace Pelvera.SharePoint.Remoting
                             Else
 
                                 errorMessage = associatedUser.Name + " is not found"
-                                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup", errorMessage)
+                                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup", errorMessage)
                             End If
                         End If
                     Catch userEx As Exception
 
                         errorMessage = "Could not associate role to the Group [" + groupName + "]"
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup", errorMessage, userEx.Message)
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup", errorMessage, userEx.Message)
                     End Try
                 Next
             Catch ex As Exception
 
                 errorMessage = "Could not associate role to the Group [" + groupName + "]"
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup", errorMessage, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup", errorMessage, ex.Message)
             End Try
         End Sub
 
@@ -338,16 +338,16 @@ Namespace Pelvera.SharePoint.Remoting
 
                             Else
                                 errorMessage = associatedUser.Name + " is not found"
-                                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup-csom", errorMessage)
+                                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup-csom", errorMessage)
                             End If
                         Catch userEx As Exception
                             errorMessage = "Could not associate role to the Group [" + [group].LoginName + "]"
-                            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup-csom", errorMessage, userEx.Message)
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup-csom", errorMessage, userEx.Message)
                         End Try
                     Next
                 Catch ex As Exception
 
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup-csom-outer", errorMessage, ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "AddAssociatedUserToGroup-csom-outer", errorMessage, ex.Message)
                 End Try
             End If
         End Sub
@@ -364,7 +364,7 @@ Namespace Pelvera.SharePoint.Remoting
 
                 Try
                     userGroupManager = New UserGroupManagement.UserGroup()
-                    userGroupManager.Url = HttpRequestManager.GetWebServiceUrl(parentWebReference.Url, HttpRequestManager.WebServiceType.UserGroup)
+                    userGroupManager.Url = HttpRequestManager.GetManagementUrl(parentWebReference.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                     userGroupManager.Credentials = parentWebReference.RequestManager.Credentials
 
                     parentWebReference.RequestManager.AssociateCredentialConfiguration(userGroupManager, parentWebReference.Url)
@@ -373,7 +373,7 @@ Namespace Pelvera.SharePoint.Remoting
                     removed = True
                 Catch ex As Exception
                     errorMessage = "Could not update the Group [" + groupName + "]"
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "Remove", errorMessage, ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "Remove", errorMessage, ex.Message)
                 Finally
 
                     If userGroupManager IsNot Nothing Then
@@ -384,7 +384,7 @@ Namespace Pelvera.SharePoint.Remoting
                 End Try
             Catch ex As Exception
 
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "RemoveGroup", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroupCollection", "RemoveGroup", ex.Message)
             End Try
 
             Return removed
@@ -408,7 +408,7 @@ Namespace Pelvera.SharePoint.Remoting
 
 
                 userGroupManager = New UserGroupManagement.UserGroup()
-                userGroupManager.Url = HttpRequestManager.GetWebServiceUrl(url, HttpRequestManager.WebServiceType.UserGroup)
+                userGroupManager.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupManager.Credentials = parentWebReference.RequestManager.Credentials
 
                 parentWebReference.RequestManager.AssociateCredentialConfiguration(userGroupManager, url)
@@ -435,7 +435,7 @@ Namespace Pelvera.SharePoint.Remoting
             Catch soapEx As System.Web.Services.Protocols.SoapException
 
                 taskSucceed = False
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CleanupGroupAssociations", soapEx.Detail.InnerText)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CleanupGroupAssociations", soapEx.Detail.InnerText)
 
             Finally
 

@@ -734,7 +734,7 @@ Namespace Pelvera.SharePoint.Remoting
         ''' Retrieves the Web site containing the views represented by this collection.
         ''' </summary>
         ''' <returns>A string containing the URL of the Web site containing the views represented by this collection.</returns>
-        Public ReadOnly Property Url() As String
+        Public ReadOnly Property Url() As String Implements IViewCollectRequest.Url
             Get
                 Return ___url
             End Get

@@ -115,7 +115,7 @@ Namespace Pelvera.SharePoint.Remoting
 			Try
 
 				proxy = New PeopleManagement.People()
-				proxy.Url = HttpRequestManager.GetServiceUrl(Me.Url, HttpRequestManager.RemotingServices.People)
+				proxy.Url = HttpRequestManager.GetManagementUrl(Me.Url, HttpRequestManager.SPWebServiceManagementName.People)
 				proxy.Credentials = Me.RequestManager.Credentials
 				Me.RequestManager.AssociateCredentialConfiguration(proxy, Me.Url)
 
@@ -198,7 +198,7 @@ Namespace Pelvera.SharePoint.Remoting
 		Public Function QueryUserName(ByVal userID As String) As String
 
 			' set default value
-			Dim queriedData As Data.DataRow() = Nothing
+			Dim queriedData As System.Data.DataRow() = Nothing
 			Dim result As String = String.Empty
 			Dim id As Integer = -1
 
@@ -260,7 +260,7 @@ Namespace Pelvera.SharePoint.Remoting
 		Public Function QueryUserName(ByVal user As String, ByVal queryType As UserNameQueryType) As String
 
 			' set default value
-			Dim queriedData As Data.DataRow() = Nothing
+			Dim queriedData As System.Data.DataRow() = Nothing
 			Dim result As String = String.Empty
 			Dim id As Integer = -1
 
@@ -366,7 +366,7 @@ Namespace Pelvera.SharePoint.Remoting
 		Public Function QueryUserDisplayName(ByVal user As String, ByVal queryType As UserNameQueryType) As String
 
 			' set default value
-			Dim queriedData As Data.DataRow() = Nothing
+			Dim queriedData As System.Data.DataRow() = Nothing
 			Dim result As String = String.Empty
 			Dim id As Integer = -1
 
@@ -441,7 +441,7 @@ Namespace Pelvera.SharePoint.Remoting
 
 			' set default value
 			Dim result As String = "-1"
-			Dim queriedData As Data.DataRow() = Nothing
+			Dim queriedData As System.Data.DataRow() = Nothing
 
 			' check if site user group table is initialized
 			If (Me._siteUserGroupTable Is Nothing = True) Then
@@ -485,7 +485,7 @@ Namespace Pelvera.SharePoint.Remoting
 
 			Try
 				proxy = New UserGroupManagement.UserGroup()
-				proxy.Url = HttpRequestManager.GetServiceUrl(Me.Url, HttpRequestManager.RemotingServices.UserGroup)
+				proxy.Url = HttpRequestManager.GetManagementUrl(Me.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
 				proxy.Credentials = Me.RequestManager.Credentials
 				Me.RequestManager.AssociateCredentialConfiguration(proxy, Me.Url)
 

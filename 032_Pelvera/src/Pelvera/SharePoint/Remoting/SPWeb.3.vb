@@ -80,7 +80,7 @@ Partial Public Class SPWeb
         wikicontent = String.Empty
         Dim wService As WebPartPagesManagement.WebPartPagesWebService = Nothing
         wService = New Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService
-        wService.Url = HttpRequestManager.GetServerUrl(Me.Url, HttpRequestManager.URLTYPE.WebPart)
+        wService.Url = HttpRequestManager.GetManagementUrl(Me.Url, HttpRequestManager.SPWebServiceManagementName.WebPart)
         wService.Credentials = Me.RequestManager.Credentials
         Me.RequestManager.AssociateCredentialConfiguration(wService, Me.Url)
         Dim PartDetails As String = String.Empty
@@ -176,12 +176,12 @@ Partial Public Class SPWeb
             Dim zoneDetailsList As List(Of WebPartZoneDetails) = New List(Of WebPartZoneDetails)
             Try
                 sourcewebservices = New Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService
-                sourcewebservices.Url = HttpRequestManager.GetServerUrl(sourceweb.Url, HttpRequestManager.URLTYPE.WebPart)
+                sourcewebservices.Url = HttpRequestManager.GetManagementUrl(sourceweb.Url, HttpRequestManager.SPWebServiceManagementName.WebPart)
                 sourcewebservices.Credentials = sourceweb.RequestManager.Credentials
                 sourceweb.RequestManager.AssociateCredentialConfiguration(sourcewebservices, sourceweb.Url)
 
                 targetwebservices = New Pelvera.SharePoint.Remoting.WebPartPagesManagement.WebPartPagesWebService
-                targetwebservices.Url = HttpRequestManager.GetServerUrl(targetWeb.Url, HttpRequestManager.URLTYPE.WebPart)
+                targetwebservices.Url = HttpRequestManager.GetManagementUrl(targetWeb.Url, HttpRequestManager.SPWebServiceManagementName.WebPart)
                 ' The target service uses this web's credentials and credential configuration, not
                 ' those of targetWeb.
                 targetwebservices.Credentials = Me.RequestManager.Credentials
@@ -400,7 +400,7 @@ Partial Public Class SPWeb
             Try
                 ws = New WebPartPagesManagement.WebPartPagesWebService
                 ws.Credentials = RequestManager.Credentials
-                ws.Url = HttpRequestManager.GetServerUrl(Me.Url, HttpRequestManager.URLTYPE.WebPart)
+                ws.Url = HttpRequestManager.GetManagementUrl(Me.Url, HttpRequestManager.SPWebServiceManagementName.WebPart)
                 RequestManager.AssociateCredentialConfiguration(ws, Me.Url)
 
                 Dim doc As XmlNode = ws.GetWebPartProperties2(pageUrl, WebPartPagesManagement.Storage.Shared, WebPartPagesManagement.SPWebServiceBehavior.Version3)

@@ -349,7 +349,7 @@ Partial Public Class SPWeb
         Try
             userGroup = New UserGroup()
 
-            userGroup.Url = HttpRequestManager.GetURL(Me.Url, HttpRequestManager.ServiceType.UserGroup)
+            userGroup.Url = HttpRequestManager.GetManagementUrl(Me.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
             userGroup.Credentials = Me.RequestManager.Credentials
 
             ' Declared As Object so AddToCollection is called late-bound.
@@ -578,7 +578,7 @@ Partial Public Class SPWeb
         Dim featureID = "f6924d36-2fa8-4f0b-b16d-06b7250180fa"
 
         Dim newobject As New WebManagement.Webs()
-        newobject.Url = HttpRequestManager.GetURL(Me.TopSiteUrl, HttpRequestManager.ServiceType.Web)
+        newobject.Url = HttpRequestManager.GetManagementUrl(Me.TopSiteUrl, HttpRequestManager.SPWebServiceManagementName.Web)
         newobject.Credentials = Me.RequestManager.Credentials
 
         Me.RequestManager.AssociateCredentialConfiguration(newobject, Me.TopSiteUrl)

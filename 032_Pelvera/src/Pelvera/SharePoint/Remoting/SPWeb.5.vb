@@ -243,7 +243,7 @@ Partial Public Class SPWeb
     Public ReadOnly Property RoleAssignmentsCSOM() As List(Of Microsoft.SharePoint.Client.RoleAssignment)
         Get
             ' Before 2010 no query is made and the field is returned as it is.
-            If (Version.Family >= SPVersion.OSSQL_2010) Then
+            If (Version.Family >= SPVersionFamily.SharePoint2010) Then
                 ' The result is cached on first read. Since a failed query yields an empty list,
                 ' that empty list is also cached and never re-queried.
                 If Me._roleAssignements Is Nothing Then
@@ -283,7 +283,7 @@ Partial Public Class SPWeb
         Dim tweb As SPWeb = Nothing
         Dim _rootweb As SPWeb = Nothing
         Try
-            If Version.Family >= SPVersion.OSSQL_2010 Then
+            If Version.Family >= SPVersionFamily.SharePoint2010 Then
                 _rootweb = CType(Me.RequestManager.CSOM.fg(Url), SPWeb)
             Else
                 ' Before 2010 the root is found by following ParentWeb recursively, one call per
@@ -312,7 +312,7 @@ Partial Public Class SPWeb
         Dim myTemplateList() As SiteManagement.Template
 
         'Sharepoint 2010 object model
-        If Version.Family >= SPVersion.OSSQL_2010 Then
+        If Version.Family >= SPVersionFamily.SharePoint2010 Then
             Try
                 Try
                     ' A zero or negative LCID is replaced by 1033 (English, United States) in
@@ -351,7 +351,7 @@ Partial Public Class SPWeb
             End Try
         Else
             Try
-                templateCollection.Url = RequestManagement.HttpRequestManager.GetWebServiceUrl(Me.Url, RequestManagement.HttpRequestManager.WebServices.Site)
+                templateCollection.Url = RequestManagement.HttpRequestManager.GetManagementUrl(Me.Url, RequestManagement.HttpRequestManager.SPWebServiceManagementName.Site)
                 templateCollection.Credentials = RequestManager.Credentials
                 Me.RequestManager.AssociateCredentialConfiguration(templateCollection, Me.Url)
                 Try

@@ -74,7 +74,7 @@ Namespace Pelvera.SharePoint.Remoting
             Else
                 Try
 
-                    sites.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.CreateProxyUrl(Me.Url, RequestManagement.HttpRequestManager.ServiceType.Site)
+                    sites.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetManagementUrl(Me.Url, RequestManagement.HttpRequestManager.SPWebServiceManagementName.Site)
                     sites.Credentials = Me.RequestManager.Credentials
                     Me.RequestManager.AssociateCredentialConfiguration(sites, Me.Url)
                     Try
@@ -197,7 +197,7 @@ Namespace Pelvera.SharePoint.Remoting
                 Try
 
                     objWebs = New WebManagement.Webs
-                    objWebs.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.CreateProxyUrl(Me.Url, RequestManagement.HttpRequestManager.ServiceType.Web)
+                    objWebs.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetManagementUrl(Me.Url, RequestManagement.HttpRequestManager.SPWebServiceManagementName.Web)
 
                     objWebs.Credentials = Me.RequestManager.Credentials
                     Me.RequestManager.AssociateCredentialConfiguration(objWebs, Me.Url)
@@ -332,7 +332,7 @@ Namespace Pelvera.SharePoint.Remoting
                 Dim errorMessage As String = String.Empty
                 Try
                     objUserGroupWS = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                    objUserGroupWS.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.CreateProxyUrl(Me.Url, RequestManagement.HttpRequestManager.ServiceType.UserGroup)
+                    objUserGroupWS.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetManagementUrl(Me.Url, RequestManagement.HttpRequestManager.SPWebServiceManagementName.UserGroup)
                     objUserGroupWS.Credentials = Me.RequestManager.Credentials
                     Me.RequestManager.AssociateCredentialConfiguration(objUserGroupWS, Me.Url)
                     ' Older servers return the users and groups as XML, which LoadAllUserGroups
@@ -435,7 +435,7 @@ Namespace Pelvera.SharePoint.Remoting
                 Dim errorMessage As String = String.Empty
                 Try
                     objUserGroupWS = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                    objUserGroupWS.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.CreateProxyUrl(Me.Url, RequestManagement.HttpRequestManager.ServiceType.UserGroup)
+                    objUserGroupWS.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetManagementUrl(Me.Url, RequestManagement.HttpRequestManager.SPWebServiceManagementName.UserGroup)
                     objUserGroupWS.Credentials = Me.RequestManager.Credentials
                     Me.RequestManager.AssociateCredentialConfiguration(objUserGroupWS, Me.Url)
                     ' Older servers return the users as XML, which LoadSiteUserPermissions parses.

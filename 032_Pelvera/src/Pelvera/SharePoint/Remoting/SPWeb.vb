@@ -180,7 +180,7 @@ Namespace Pelvera.SharePoint.Remoting
         ''' </summary>
         Friend Sub LoadWebInfo()
             Try
-                If Me.RequestManager.VersionFamily >= SPVersionFamily.SP2010_RTM Then
+                If Me.RequestManager.VersionFamily >= SPVersionFamily.SharePoint2010 Then
                     Me.RequestManager.CSOM.GetWebInfo(Me, Me.m_MasterUrl, Me.m_WebTemplate, m_CustomMasterUrl, m_QuickLaunchEnabled, m_TreeViewEnabled, m_QuickLaunchNodes, m_InheritTopNavigation, m_TopNavigationNodes, m_LastItemModifiedDate)
                 End If
                 ' This runs for every version family, so older servers get only the internal name
@@ -261,16 +261,16 @@ Namespace Pelvera.SharePoint.Remoting
         ''' <returns>Returns the found file object</returns>
         Public Function GetFile(ByVal url As String) As SPFile
             Dim file As SPFile = Nothing
-            Dim objectUrl As WebObjectUrl = Nothing
+            Dim objectUrl As ObjectSearchHandler = Nothing
 
             Try
-                objectUrl = New WebObjectUrl(Me, url)
+                objectUrl = New ObjectSearchHandler(Me, url)
                 objectUrl.Search(SearchType.File)
 
                 ' A URL that resolves to any other kind of object returns Nothing, the same as a
                 ' failed search.
                 If objectUrl.SourceUrlType = RemoteObjectType.File Then
-                    file = objectUrl.File
+                    file = objectUrl.SearchedFileResult
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetFile", url, ex.Message)
@@ -287,16 +287,16 @@ Namespace Pelvera.SharePoint.Remoting
         ''' <returns>Returns the found folder object</returns>
         Public Function GetFolder(ByVal url As String) As SPFolder
             Dim folder As SPFolder = Nothing
-            Dim objectUrl As WebObjectUrl = Nothing
+            Dim objectUrl As ObjectSearchHandler = Nothing
 
             Try
-                objectUrl = New WebObjectUrl(Me, url)
+                objectUrl = New ObjectSearchHandler(Me, url)
                 objectUrl.Search(SearchType.Folder)
 
                 If objectUrl.SourceUrlType = RemoteObjectType.Folder Then
-                    folder = objectUrl.Folder
+                    folder = objectUrl.SearchedFolderResult
                 ElseIf objectUrl.SourceUrlType = RemoteObjectType.List Then
-                    folder = objectUrl.List.Root
+                    folder = objectUrl.SearchedListResult.Root
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetFolder", url, ex.Message)
@@ -335,14 +335,14 @@ Namespace Pelvera.SharePoint.Remoting
         ''' <returns>Returns the found list item object</returns>
         Public Function GetItem(ByVal url As String) As SPListItem
             Dim listItem As SPListItem = Nothing
-            Dim objectUrl As WebObjectUrl = Nothing
+            Dim objectUrl As ObjectSearchHandler = Nothing
 
             Try
-                objectUrl = New WebObjectUrl(Me, url)
+                objectUrl = New ObjectSearchHandler(Me, url)
                 objectUrl.Search(SearchType.ListItem)
 
                 If objectUrl.SourceUrlType = RemoteObjectType.ListItem Then
-                    listItem = objectUrl.ListItem
+                    listItem = objectUrl.SearchedListItemResult
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetListItem", url, ex.Message)
@@ -359,14 +359,14 @@ Namespace Pelvera.SharePoint.Remoting
         ''' <returns>Returns the found list object</returns>
         Public Function GetList(ByVal url As String) As SPList
             Dim list As SPList = Nothing
-            Dim objectUrl As WebObjectUrl = Nothing
+            Dim objectUrl As ObjectSearchHandler = Nothing
 
             Try
-                objectUrl = New WebObjectUrl(Me, url)
+                objectUrl = New ObjectSearchHandler(Me, url)
                 objectUrl.Search(SearchType.List)
                 ' Unlike the other getters, SourceUrlType is not checked here, and whatever List
                 ' the search left is returned.
-                list = objectUrl.List
+                list = objectUrl.SearchedListResult
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetList", url, ex.Message)
             Finally
@@ -388,7 +388,7 @@ Namespace Pelvera.SharePoint.Remoting
 
                 ' SharePoint 2010 and later go through CSOM with this web, and earlier versions go
                 ' through SOAP. The webUrl argument is used only on the SOAP path.
-                If Me.Version.Family >= SPVersionFamily.SP2010_RTM Then
+                If Me.Version.Family >= SPVersionFamily.SharePoint2010 Then
                     returnValue = Me.RequestManager.CSOM.DeleteList(Me, listName, url)
                 Else
                     returnValue = Me.RequestManager.Soap.DeleteList(webUrl, listName, url)
@@ -411,7 +411,7 @@ Namespace Pelvera.SharePoint.Remoting
         Public Function GetRemoteObject(ByVal url As String, ByRef type As RemoteObjectType) As Object
             Dim returnObject As Object = Nothing
 
-            Dim objectUrl As WebObjectUrl = Nothing
+            Dim objectUrl As ObjectSearchHandler = Nothing
 
             ' Type is reset before the search, so on an exception the caller gets Unknown together
             ' with Nothing.
@@ -420,7 +420,7 @@ Namespace Pelvera.SharePoint.Remoting
             Try
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb-ObjectSearchHandler", "OnSearch", "Enumerating all lists", "Start")
 
-                objectUrl = New WebObjectUrl(Me, url)
+                objectUrl = New ObjectSearchHandler(Me, url)
                 objectUrl.Search(SearchType.Any)
 
                 type = objectUrl.SourceUrlType
@@ -436,16 +436,16 @@ Namespace Pelvera.SharePoint.Remoting
                         returnObject = Me
 
                     Case RemoteObjectType.File
-                        returnObject = objectUrl.File
+                        returnObject = objectUrl.SearchedFileResult
 
                     Case RemoteObjectType.ListItem
-                        returnObject = objectUrl.ListItem
+                        returnObject = objectUrl.SearchedListItemResult
 
                     Case RemoteObjectType.Folder
-                        returnObject = objectUrl.Folder
+                        returnObject = objectUrl.SearchedFolderResult
 
                     Case RemoteObjectType.List
-                        returnObject = objectUrl.List
+                        returnObject = objectUrl.SearchedListResult
                 End Select
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetRemoteObject", url, ex.Message)

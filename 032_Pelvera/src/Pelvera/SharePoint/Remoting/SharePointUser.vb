@@ -202,7 +202,7 @@ Public Class SharePointUser
                 _RoleDefinitions = GetAssociatedRoles(_LoginName)
             End If
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUsereGroup", "LoadGroupDetails", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUsereGroup", "LoadGroupDetails", ex.Message)
         End Try
     End Sub
 
@@ -230,7 +230,7 @@ Public Class SharePointUser
                             Exit For
                         End If
                     Catch ex As Exception
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", " GetAssociatedRole- CSOM", ex.Message, _LoginName)
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPUserGroup", " GetAssociatedRole- CSOM", ex.Message, _LoginName)
                     End Try
                 Next
                 rdColl = _RoleDefinitions
@@ -243,7 +243,7 @@ Public Class SharePointUser
                 Dim message As String = String.Empty
                 Try
                     proxy = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup
-                    proxy.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetServiceUrl(_ParentWeb.Url, Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.ServiceName.UserGroup)
+                    proxy.Url = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.GetManagementUrl(_ParentWeb.Url, Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager.SPWebServiceManagementName.UserGroup)
                     proxy.Credentials = _ParentWeb.RequestManager.Credentials
                     _ParentWeb.RequestManager.AssociateCredentialConfiguration(proxy, _ParentWeb.Url)
                     result = proxy.GetRoleCollectionFromUser(userName)
@@ -270,7 +270,7 @@ Public Class SharePointUser
                     End If
                 Catch ex As Exception
                     message = "Could not load associated roles for the user [" & userName & "]"
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPGroupUser", "GetAssociatedRoles", message, ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPGroupUser", "GetAssociatedRoles", message, ex.Message)
                 Finally
                     ' The proxy is disposed on every path.
                     If Not proxy Is Nothing Then
@@ -280,7 +280,7 @@ Public Class SharePointUser
                 End Try
                 rdColl = _RoleDefinitions
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPGroupUser", "GetAssociatedRoles", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPGroupUser", "GetAssociatedRoles", ex.Message)
             Finally
 
             End Try

@@ -81,7 +81,7 @@ Public Class SharePointUserCollection
                     End If
                 End If
                 userGroup_ = New UserGroup()
-                userGroup_.Url = HttpRequestManager.GetServiceUrl(url, HttpRequestManager.HttpService.UserGroup)
+                userGroup_.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroup_.Credentials = web.RequestManager.Credentials
                 Me.web.RequestManager.AssociateCredentialConfiguration(userGroup_, url)
                 Dim info As PrincipalInfo = web.ResolvePrincipalLoginName(pricipal)
@@ -127,7 +127,7 @@ Public Class SharePointUserCollection
                     End If
                 End If
                 userGroup_ = New UserGroup()
-                userGroup_.Url = HttpRequestManager.GetServiceUrl(url, HttpRequestManager.HttpService.UserGroup)
+                userGroup_.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroup_.Credentials = web.RequestManager.Credentials
                 Me.web.RequestManager.AssociateCredentialConfiguration(userGroup_, url)
                 ' Removals stop at the first failure and return False, leaving earlier roles

@@ -21,7 +21,7 @@ Namespace Pelvera.SharePoint.Remoting.Admin
      System.Web.Services.WebServiceBindingAttribute(Name:="AdminSoap", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/")>  _
     Public Class [Admin]
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
-        Implements Global.App.SharePointSync.IAuthHeaderOptions
+        Implements Global.Pelvera.SharePoint.Remoting.RequestManagement.IHttpWebRequestConfiguration
         
         ''' <summary>
         ''' Read on every request, so a change applies to the next call, not to calls already under
@@ -74,7 +74,7 @@ Namespace Pelvera.SharePoint.Remoting.Admin
         ''' Write-only. It sets no header itself; GetWebRequest reads the flag when each request is
         ''' built.
         ''' </summary>
-        Public WriteOnly Property IncludeFormsAuthAcceptedHeader() As Boolean Implements Global.App.SharePointSync.IAuthHeaderOptions.IncludeFormsAuthAcceptedHeader
+        Public WriteOnly Property IncludeFormsAuthAcceptedHeader() As Boolean Implements Global.Pelvera.SharePoint.Remoting.RequestManagement.IHttpWebRequestConfiguration.IncludeFormsAuthAcceptedHeader
             Set(ByVal value As Boolean)
                 _includeFormsAuthAcceptedHeader = value
             End Set

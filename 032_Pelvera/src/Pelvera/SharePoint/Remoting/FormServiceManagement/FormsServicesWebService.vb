@@ -22,7 +22,7 @@ Namespace Pelvera.SharePoint.Remoting.FormServiceManagement
      System.Web.Services.WebServiceBindingAttribute(Name:="FormsServicesWebServiceSoap", [Namespace]:="http://schemas.microsoft.com/office/infopath/2007/formsServices")>  _
     Public Class FormsServicesWebService
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
-        Implements App.SharePointSync.IAuthHeaderOptions
+        Implements Pelvera.SharePoint.Remoting.RequestManagement.IHttpWebRequestConfiguration
 
         ''' <summary>
         ''' Defaults to False, so requests carry the dyh() value until the property is set. It is
@@ -65,7 +65,7 @@ Namespace Pelvera.SharePoint.Remoting.FormServiceManagement
         ''' knowing the proxy type. There is no getter, so only whoever set it knows the current
         ''' value.
         ''' </summary>
-        Public WriteOnly Property IncludeFormsAuthAcceptedHeader As Boolean Implements App.SharePointSync.IAuthHeaderOptions.IncludeFormsAuthAcceptedHeader
+        Public WriteOnly Property IncludeFormsAuthAcceptedHeader As Boolean Implements Pelvera.SharePoint.Remoting.RequestManagement.IHttpWebRequestConfiguration.IncludeFormsAuthAcceptedHeader
             Set(ByVal value As Boolean)
                 _includeFormsAuthAcceptedHeader = value
             End Set

@@ -80,7 +80,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Dim datetimevalue As DateTime = DateTime.Now()
                             ' On a failed parse TryParse sets the value to DateTime.MinValue, not
                             ' the DateTime.Now assigned above.
-                            DateTime.TryParse(planningPropertyValues(keys), cultureinfo, Globalization.DateTimeStyles.None, datetimevalue)
+                            DateTime.TryParse(planningPropertyValues(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
                             ' Only the Kind changes, not the clock value: a parsed 10:00 with kind
                             ' Utc is sent as 10:00 UTC.
                             datetimevalue = New DateTime(datetimevalue.Ticks, timeZoneList(keys))
@@ -182,7 +182,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 If (timeZoneList.ContainsKey(keys)) Then
                                     Dim cultureinfo As New CultureInfo(list.Locale)
                                     Dim datetimevalue As DateTime = DateTime.Now()
-                                    DateTime.TryParse(planningPropertyValues(keys), cultureinfo, Globalization.DateTimeStyles.None, datetimevalue)
+                                    DateTime.TryParse(planningPropertyValues(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
                                     datetimevalue = New DateTime(datetimevalue.Ticks, timeZoneList(keys))
                                     item(keys) = datetimevalue
                                 Else
@@ -329,7 +329,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             If (timeZoneList.ContainsKey(keys)) Then
                                 Dim cultureinfo As New CultureInfo(list.Locale)
                                 Dim datetimevalue As DateTime = DateTime.Now()
-                                DateTime.TryParse(planProp(keys), cultureinfo, Globalization.DateTimeStyles.None, datetimevalue)
+                                DateTime.TryParse(planProp(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
                                 datetimevalue = New DateTime(datetimevalue.Ticks, timeZoneList(keys))
                                 lItem(keys) = datetimevalue
                             Else
@@ -357,7 +357,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         If (Not String.IsNullOrEmpty(editorString)) Then
                             lItem("Editor") = editorString
                         End If
-                        lItem("_ModerationStatus") = GetApprovalInt(planProp("_ModerationStatus"))
+                        lItem("_ModerationStatus") = GetApprovalStatus(planProp("_ModerationStatus"))
                         lItem("_ModerationComments") = planProp("_ModerationComments")
                         lItem.Update()
                         context.ExecuteQuery()
@@ -426,7 +426,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             If (timeZoneList.ContainsKey(keys)) Then
                                 Dim cultureinfo As New CultureInfo(list.Locale)
                                 Dim datetimevalue As DateTime = DateTime.Now()
-                                DateTime.TryParse(planProp(keys), cultureinfo, Globalization.DateTimeStyles.None, datetimevalue)
+                                DateTime.TryParse(planProp(keys), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
                                 datetimevalue = New DateTime(datetimevalue.Ticks, timeZoneList(keys))
                                 litem(keys) = datetimevalue
                             Else
@@ -447,15 +447,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Dim datetimevalue As DateTime = DateTime.Now()
                             ' Here Modified is always labelled Utc, whatever timeZoneList says.
                             ' The first pass above used the kind from timeZoneList.
-                            DateTime.TryParse(planProp("Modified"), cultureinfo, Globalization.DateTimeStyles.None, datetimevalue)
-                            datetimevalue = New DateTime(datetimevalue.Ticks, Globalization.DateTimeKind.Utc)
+                            DateTime.TryParse(planProp("Modified"), cultureinfo, System.Globalization.DateTimeStyles.None, datetimevalue)
+                            datetimevalue = New DateTime(datetimevalue.Ticks, System.DateTimeKind.Utc)
                             litem("Modified") = datetimevalue
                         End If
                         editorString = planProp("Editor")
                         If (Not String.IsNullOrEmpty(editorString)) Then
                             litem("Editor") = editorString
                         End If
-                        litem("_ModerationStatus") = GetApprovalInt(planProp("_ModerationStatus"))
+                        litem("_ModerationStatus") = GetApprovalStatus(planProp("_ModerationStatus"))
                         litem("_ModerationComments") = planProp("_ModerationComments")
                         litem.Update()
                         context.ExecuteQuery()

@@ -84,7 +84,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Dim val As DateTime = DateTime.Now
                                 ' Dates are parsed in the list's locale. If parsing fails,
                                 ' TryParse sets val to DateTime.MinValue rather than keeping Now.
-                                DateTime.TryParse(propValues(propNames), regionalSetting, Globalization.DateTimeStyles.None, val)
+                                DateTime.TryParse(propValues(propNames), regionalSetting, System.Globalization.DateTimeStyles.None, val)
                                 ' The ticks are kept and only the kind from dateTimeList is
                                 ' attached, so no time conversion happens. For example, a parsed
                                 ' 10:00 stays 10:00, now marked Utc.
@@ -115,7 +115,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         If Not String.IsNullOrEmpty(propValues("Editor")) Then
                             item("Editor") = propValues("Editor")
                         End If
-                        item("_ModerationStatus") = GetModerationStatusValue(propValues("_ModerationStatus"))
+                        item("_ModerationStatus") = GetApprovalStatus(propValues("_ModerationStatus"))
                         item("_ModerationComments") = propValues("_ModerationComments")
 
                         item.Update()

@@ -41,7 +41,7 @@ Partial Public Class CSOMRequestManager
                         ' Size is requested only when VersionFamily is above O365_ONLY; in the
                         ' other branch it stays unloaded, so VersionRequestResult must not depend
                         ' on it there.
-                        If crm.VersionFamily > VERSION_COMPATIBILITY.O365_ONLY Then
+                        If crm.VersionFamily > SPVersionFamily.SharePoint2010 Then
                             ctx.Load(version, Function(w) w.Created, Function(w) w.CreatedBy, Function(w) w.Size, Function(w) w.Url, Function(w) w.IsCurrentVersion, Function(w) w.CheckInComment)
                         Else
                             ctx.Load(version, Function(w) w.Created, Function(w) w.CreatedBy, Function(w) w.Url, Function(w) w.IsCurrentVersion, Function(w) w.CheckInComment)
@@ -109,9 +109,9 @@ Partial Public Class CSOMRequestManager
                             Exit For
                         End If
 
-                        Dim xmlDoc As New Xml.XmlDocument()
+                        Dim xmlDoc As New System.Xml.XmlDocument()
                         xmlDoc.LoadXml(ilist.SchemaXml)
-                        Dim rowsElement As Xml.XmlElement = xmlDoc.DocumentElement
+                        Dim rowsElement As System.Xml.XmlElement = xmlDoc.DocumentElement
 
                         Dim relativepath As String = SPUtility.GetAttributeValueAsString("RootFolder", rowsElement)
 

@@ -29,7 +29,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 ' The Using disposes the client context on every path, including the rethrow
                 ' below.
-                Using clientContext As ClientContext = ex.CreateClientContext(request.Url)
+                Using clientContext As ClientContext = m_HttpRequestManager.CreateClientContext(request.Url)
 
                     Dim lists As ListCollection = clientContext.Web.Lists
 
@@ -62,10 +62,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 ' Only a 403 under the federated provider is retried, once, after
                                 ' ex.RefreshContext. Other web errors are not retried here.
-                                If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso ex.Provider = StsProvider.Federated Then
+                                If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
 
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList - extend (local caching)", "Retry", DateTime.Now)
-                                    ex.RefreshContext()
+                                    m_HttpRequestManager.RefreshContext()
 
                                     ' The query is rebuilt and sent again. A second failure
                                     ' propagates to the outer handler.
@@ -95,7 +95,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                     ' Cancellation is checked once per list. Anything written
                                     ' before the cancel stays in the file.
-                                    If ex.CancelRequested Then
+                                    If m_HttpRequestManager.CancelRequested Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList", "User canceled the list enumeration process")
                                         Exit For
                                     End If
@@ -154,10 +154,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 ' This uses the same single retry rule as the cache branch: a 403
                                 ' under the federated provider only.
-                                If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso ex.Provider = StsProvider.Federated Then
+                                If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
 
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList - extend", "Retry", DateTime.Now)
-                                    ex.RefreshContext()
+                                    m_HttpRequestManager.RefreshContext()
 
 
                                     listCol = clientContext.LoadQuery(Of List)(lists.Include(Function(item) item.SchemaXml))
@@ -171,7 +171,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             For Each item As List In listCol
                                 'collect using SchemaXml
                                 Try
-                                    If ex.CancelRequested Then
+                                    If m_HttpRequestManager.CancelRequested Then
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList", "User canceled the list enumeration process")
                                         Exit For
                                     End If
@@ -215,10 +215,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Catch webEx As WebException
 
 
-                            If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso ex.Provider = StsProvider.Federated Then
+                            If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
 
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList - not extend", "Retry", DateTime.Now)
-                                ex.RefreshContext()
+                                m_HttpRequestManager.RefreshContext()
                                 ' The retry query omits RootFolder. The per-list Load below
                                 ' fetches it in either case.
                                 col = clientContext.LoadQuery(Of List)(lists.Include(Function(item) item.SchemaXml,
@@ -239,7 +239,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Dim baseTemplate As Integer
                             Dim listBaseType As Integer
                             Try
-                                If ex.CancelRequested Then
+                                If m_HttpRequestManager.CancelRequested Then
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList", "User canceled the list enumeration process")
                                     Exit For
                                 End If
@@ -274,10 +274,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                     ' The root folder load is retried once on a federated 403,
                                     ' repeating the same library filter.
-                                    If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso ex.Provider = StsProvider.Federated Then
+                                    If CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso m_HttpRequestManager.Provider = StsProvider.Federated Then
 
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CollectList - not extend (load root folder)", "Retry", DateTime.Now)
-                                        ex.RefreshContext()
+                                        m_HttpRequestManager.RefreshContext()
                                         If request.CollectLibrariesOnly Then
                                             If (isLibrary) Then
                                                 clientContext.Load(item.RootFolder)

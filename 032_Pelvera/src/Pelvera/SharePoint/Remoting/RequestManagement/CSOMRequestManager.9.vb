@@ -96,7 +96,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Try
                         ' A malformed ListGuid throws here and is caught and logged by the inner
                         ' handler.
-                        Dim lstSource As List = context.Web.Lists.GetById(New Guid(rqst.ListGuid))
+                        Dim lstSource As List = context.Web.Lists.GetById(rqst.ListGuid)
                         Dim itmSource As ListItem = lstSource.GetItemById(rqst.ListItemID)
                         Try
                             context.Load(lstSource)

@@ -23,6 +23,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Friend Sub New(ByVal httpManager As HttpRequestManager)
             m_HttpRequestManager = httpManager
+            ' The other CSOMRequestManager files read the same manager under these names.
+            _parentHttpRequestManager = httpManager
+            ek = httpManager
+            crm = httpManager
+            _httpRequestManager = httpManager
         End Sub
 
         ''' <summary>
@@ -43,7 +48,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' after the manager refreshes its context. If the retry fails, the
                         ' exception goes to the outer Catch and the method returns False.
                         If CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.Forbidden AndAlso Me.m_HttpRequestManager.Provider = StsProvider.Federated Then
-                            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", "Retry", DateTime.Now)
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", "Retry", DateTime.Now)
                             Me.m_HttpRequestManager.RefreshContext()
                             clientContext.Load(rawfile)
                             clientContext.ExecuteQuery()
@@ -72,7 +77,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Return True
 
                 Catch ex As Exception
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", ex.Message, docUrl)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "OpenBinaryDirect", ex.Message, docUrl)
                     Return False
                 End Try
             End Using
@@ -163,7 +168,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     docurl = "/" + docurl
                 End If
                 Dim fileCreationInformation As New FileCreationInformation()
-                fileCreationInformation.Content = ConvertStreamToByteArray(stream)
+                fileCreationInformation.Content = ReadFully(stream)
                 fileCreationInformation.Url = docurl
                 ' An existing file at the same URL is replaced rather than causing a failure.
                 fileCreationInformation.Overwrite = True
@@ -177,13 +182,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Microsoft.SharePoint.Client.ServerException
                 ' Prefers the server's error value as the message and falls back to ex.Message.
                 If (ex.ServerErrorValue Is Nothing = False) Then
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOmRequestManager", "UploadDocumentCSOM- new file", siteUrl, docurl, ex.Message, ex.ServerErrorValue)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOmRequestManager", "UploadDocumentCSOM- new file", siteUrl, docurl, ex.Message, ex.ServerErrorValue)
                     ' An exception thrown inside a Catch is not caught by the later Catch blocks
                     ' of the same Try. This one goes straight to the caller after Finally disposes
                     ' the context.
                     Throw New Exception(ex.ServerErrorValue)
                 Else
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM-new file2", siteUrl, docurl, ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM-new file2", siteUrl, docurl, ex.Message)
                     Throw New Exception(ex.Message)
                 End If
             Catch ex As Net.WebException
@@ -195,7 +200,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Dim respStream As Stream = resp.GetResponseStream()
                     Dim myReader As StreamReader = New StreamReader(respStream)
                     Dim errString As String = myReader.ReadToEnd()
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM-web ex", siteUrl, docurl, ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM-web ex", siteUrl, docurl, ex.Message)
 
                     If String.IsNullOrEmpty(errString) = True Then
                         Throw New Exception(ex.Message)
@@ -206,7 +211,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Throw New Exception(ex.Message)
                 End If
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM-ex", siteUrl, docurl, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM-ex", siteUrl, docurl, ex.Message)
                 Throw New Exception(ex.Message)
             Finally
 
@@ -240,7 +245,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 clientContext.ExecuteQuery()
             Catch ex As Exception
                 error1 = ex.Message
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CheckIn", serverRelativeUrl, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CheckIn", serverRelativeUrl, ex.Message)
                 success = False
             Finally
 
@@ -274,7 +279,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Exception
                 success = False
                 error1 = ex.Message
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CheckOut", serverRelativeUrl, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "CheckOut", serverRelativeUrl, ex.Message)
             Finally
 
                 If (clientContext IsNot Nothing) Then
@@ -306,7 +311,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Exception
                 success = False
                 error1 = ex.Message
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UndoCheckOut", serverRelativeUrl, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UndoCheckOut", serverRelativeUrl, ex.Message)
             Finally
 
                 If (clientContext IsNot Nothing) Then
@@ -339,7 +344,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Exception
                 success = False
                 error1 = ex.Message
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "DeleteCSOM", serverRelativeUrl, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "DeleteCSOM", serverRelativeUrl, ex.Message)
             Finally
 
                 If (clientContext IsNot Nothing) Then
@@ -373,10 +378,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Microsoft.SharePoint.Client.File.SaveBinaryDirect(clientContext, serverRelativeUrl, stream1, True)
             Catch ex As Microsoft.SharePoint.Client.ServerException
                 If (ex.ServerErrorValue Is Nothing = False) Then
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM", "Server Exception", siteUrl, serverRelativeUrl, ex.Message, ex.ServerErrorValue)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM", "Server Exception", siteUrl, serverRelativeUrl, ex.Message, ex.ServerErrorValue)
                     error1 = ex.ServerErrorValue
                 Else
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM", "Server Exception", siteUrl, serverRelativeUrl, ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM", "Server Exception", siteUrl, serverRelativeUrl, ex.Message)
                     error1 = ex.Message
                 End If
                 success = False
@@ -392,10 +397,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         error1 = errString
                     End If
                 End If
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM", "WebException", siteUrl, serverRelativeUrl, error1)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM", "WebException", siteUrl, serverRelativeUrl, error1)
                 success = False
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM", "CommonException", siteUrl, serverRelativeUrl, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UploadDocumentCSOM", "CommonException", siteUrl, serverRelativeUrl, ex.Message)
                 error1 = ex.Message
                 success = False
             Finally
@@ -465,15 +470,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Catch ex As Microsoft.SharePoint.Client.ServerException
                 If ex.ServerErrorValue Is Nothing = False Then
                     errorString = ex.ServerErrorValue
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UpdateFolderMetadataCSOM", "Fields could not be updated", ex.Message, ex.ServerErrorValue)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UpdateFolderMetadataCSOM", "Fields could not be updated", ex.Message, ex.ServerErrorValue)
                 Else
                     errorString = ex.Message
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UpdateFolderMetadataCSOM", "Fields could not be updated", ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UpdateFolderMetadataCSOM", "Fields could not be updated", ex.Message)
                 End If
                 success = False
             Catch ex As Exception
                 errorString = ex.Message
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UpdateFolderMetadataCSOM", "Fields could not be updated", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("CSOMRequestManager", "UpdateFolderMetadataCSOM", "Fields could not be updated", ex.Message)
                 success = False
             Finally
                 If (clientContext IsNot Nothing) Then

@@ -170,7 +170,7 @@ Public Class HttpRequestManager
                     End If
                 End If
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "FederatedIdentityName", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "FederatedIdentityName", ex.Message)
             End Try
 
             Return _federatedIdentityName
@@ -191,7 +191,7 @@ Public Class HttpRequestManager
         _credentials = Net.CredentialCache.DefaultNetworkCredentials
         _provider = StsProvider.Federated
         _sharedWindow = Nothing
-        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Construction - Simple", "Client-side SharePoint Object Model - CSOM", If(_useCsomApi, "Enabled", "Disabled"))
+        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Construction - Simple", "Client-side SharePoint Object Model - CSOM", If(_useCsomApi, "Enabled", "Disabled"))
         _remoteManagerSoap = New SoapRequestManager(Me)
         _remoteManagerRpc = New RpcRequestManager(Me)
         _remoteManagerRest = New RestRequestManager(Me)
@@ -214,7 +214,7 @@ Public Class HttpRequestManager
             Me._credentials = credentials
             _provider = provider
             _isSharedWindowCreated = True
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Construction", "Client-side SharePoint Object Model - CSOM", If(_useCsomApi, "Enabled", "Disabled"))
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Construction", "Client-side SharePoint Object Model - CSOM", If(_useCsomApi, "Enabled", "Disabled"))
             _remoteManagerSoap = New SoapRequestManager(Me)
             _remoteManagerRpc = New RpcRequestManager(Me)
             _remoteManagerRest = New RestRequestManager(Me)
@@ -317,7 +317,7 @@ Public Class HttpRequestManager
 
         Try
 
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", requestType.ToString())
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", requestType.ToString())
 
             If requestType = RequestType.CollectSubArea Then
                 Soap.CollectSubAreas(CType(requestObject, IAreaCollectRequest))
@@ -397,7 +397,7 @@ Public Class HttpRequestManager
                 If _sharepointAuthenticationType <= SPVersionFamily.SharePoint2007 Then
                     Soap.CollectScopes(CType(requestObject, IScopeCollectRequest))
                 Else
-                    Rest.CollectScopeForSP2013(CType(requestObject, IScopeCollectRequest))
+                    Rest.QueryResultSources(CType(requestObject, IScopeCollectRequest))
                 End If
             ElseIf requestType = RequestType.CollectManagedProperty Then
                 Soap.CollectManagedProperties(CType(requestObject, IManagedPropertyCollectRequest))
@@ -406,10 +406,10 @@ Public Class HttpRequestManager
             End If
 
         Catch ex As RemotingException
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", ex.Message)
             If ex.InnerException IsNot Nothing AndAlso TypeOf (ex.InnerException) Is SoapException Then
                 Dim soapEx As SoapException = CType(ex.InnerException, SoapException)
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", ex.Message, soapEx.Detail.InnerText)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", ex.Message, soapEx.Detail.InnerText)
             End If
             ' Both failure paths block the calling thread for 10 seconds. A RemotingException is
             ' rethrown; any other exception ends here and the caller sees a normal return.
@@ -417,7 +417,7 @@ Public Class HttpRequestManager
 
             Throw
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "SendRequest", ex.Message)
             System.Threading.Thread.Sleep(10000)
         End Try
 
@@ -497,9 +497,9 @@ Public Class HttpRequestManager
                 Next
                 decodedValue = Encoding.UTF8.GetString(bytes)
             Catch ex As OverflowException
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "HtmlDecode", "OverflowException", "No need of explicit large characters set support since it might have been done already.", ex.Message, htmlValue, ex.StackTrace)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "HtmlDecode", "OverflowException", "No need of explicit large characters set support since it might have been done already.", ex.Message, htmlValue, ex.StackTrace)
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "HtmlDecode", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "HtmlDecode", ex.Message)
             End Try
         End If
         Return decodedValue
@@ -510,7 +510,7 @@ Public Class HttpRequestManager
         Try
             unescapedUrl = Uri.UnescapeDataString(url)
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UnescapeDataString", url, ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UnescapeDataString", url, ex.Message)
             Try
                 unescapedUrl = HttpUtility.UrlDecode(url)
             Catch ex1 As Exception
@@ -571,7 +571,7 @@ Public Class HttpRequestManager
                     serverVersion = webResponse.Headers.Get(VERSION_BODY_TAG)
                     serverVersionSegments = serverVersion.Split("."c)
                     If Not String.IsNullOrEmpty(serverVersion) Then
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", "Server Version", serverVersion.Trim())
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", "Server Version", serverVersion.Trim())
                     End If
                     If _authenticationMode = AuthenticationMode.None Then
                         _authenticationMode = AuthenticationMode.Windows
@@ -591,11 +591,11 @@ Public Class HttpRequestManager
                     _doesSiteUsesClaims = True
                     serverVersion = webResponse.Headers.Get(VERSION_BODY_TAG)
                     If Not String.IsNullOrEmpty(serverVersion) Then
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails.", "Server Version", serverVersion)
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails.", "Server Version", serverVersion)
                     End If
                     serverVersionSegments = serverVersion.Split("."c)
                     If Not String.IsNullOrEmpty(webResponse.Headers.Get(AUTHENTICATE_HEADER)) Then
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", "Authentication Type", _authenticationType.ToString())
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", "Authentication Type", _authenticationType.ToString())
                     End If
                     _sharepointVersion = New SPVersion(CInt(serverVersionSegments(0)), CInt(serverVersionSegments(1)), CInt(serverVersionSegments(2)), CInt(serverVersionSegments(3)))
                 End If
@@ -603,10 +603,10 @@ Public Class HttpRequestManager
                     _sharepointAuthenticationType = _sharepointVersion.Family
                 End If
             End If
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", "Authentication Mode", _authenticationMode.ToString())
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", "Authentication Type", _authenticationType.ToString())
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", "Authentication Mode", _authenticationMode.ToString())
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", "Authentication Type", _authenticationType.ToString())
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "LoadHeaderDetails", ex.Message)
         Finally
             ' The response passed in is always closed here, so callers must not read it
             ' afterwards.
@@ -867,7 +867,7 @@ Public Class HttpRequestManager
         End Get
         Set(value As Boolean)
             _useCsomApi = value
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), NameOf(UseCsomApi), If(_useCsomApi, "Enabled", "Disabled"))
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), NameOf(UseCsomApi), If(_useCsomApi, "Enabled", "Disabled"))
         End Set
     End Property
 
@@ -1117,7 +1117,7 @@ Public Class HttpRequestManager
                     End If
                 End If
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "AssociateCredentialCookie", "Preparing query, viewfields and viewattributes ", "Assigning cookies", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "AssociateCredentialCookie", "Preparing query, viewfields and viewattributes ", "Assigning cookies", ex.Message)
             End Try
         Else
             If _cookieContainer IsNot Nothing Then
@@ -1159,7 +1159,7 @@ Public Class HttpRequestManager
         ' network credentials the user name is empty, so Nothing is returned without a sign-in.
         Dim userCredential As NetworkCredential = CType(_credentials, NetworkCredential)
 
-        If AuthenticationMode = Remoting.RequestManagement.AuthenticationMode.Forms AndAlso _provider = StsProvider.Default AndAlso Not String.IsNullOrWhiteSpace(userCredential.UserName) Then
+        If AuthenticationMode = AuthenticationManagement.AuthenticationMode.Forms AndAlso _provider = StsProvider.Default AndAlso Not String.IsNullOrWhiteSpace(userCredential.UserName) Then
             ' Result variable to store the current user's cookie
             Dim cookie As Net.Cookie
             Dim cookies As CookieCollection
@@ -1187,17 +1187,17 @@ Public Class HttpRequestManager
                     cookie = cookies(result.CookieName)
                     Try
                         If cookie.Expired Then
-                            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetCookie", "Cookie Expired")
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetCookie", "Cookie Expired")
                         End If
                     Catch ex As Exception
 
                     End Try
 
                 Else
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetCookie", "Unable to retrieve cookie", result.ErrorCode)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetCookie", "Unable to retrieve cookie", result.ErrorCode)
                 End If
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetCookie", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetCookie", ex.Message)
             Finally
                 ' The authentication proxy is disposed on every path once created.
                 If authenticator IsNot Nothing Then
@@ -1238,12 +1238,12 @@ Public Class HttpRequestManager
                 targetUri = New Uri(url)
                 targetUrl = targetUri.GetLeftPart(UriPartial.Authority)
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", url, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", url, ex.Message)
                 targetUrl = url
             End Try
 
             If updater IsNot Nothing AndAlso updater.IsCancelRequested Then
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "User aborted the connection process")
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "User aborted the connection process")
                 Return Nothing
             End If
 
@@ -1257,7 +1257,7 @@ Public Class HttpRequestManager
                     _cookieContainer = GetISAAuthenticatedCookie(targetUrl)
                 End If
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "GetISAAuthenticatedCookie", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "GetISAAuthenticatedCookie", ex.Message)
                 ' Continue to GetServerVersion
             End Try
 
@@ -1295,7 +1295,7 @@ Public Class HttpRequestManager
                     Soap.GetWebUrlFromUrl(targetUrl, url, webUrl)
 
                     If updater IsNot Nothing AndAlso updater.IsCancelRequested Then
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect-sp07", "User aborted the connect process")
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect-sp07", "User aborted the connect process")
                         Return Nothing
                     End If
 
@@ -1328,7 +1328,7 @@ Public Class HttpRequestManager
                     End If
 
                     If updater IsNot Nothing AndAlso updater.IsCancelRequested Then
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "User aborted the connection process")
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "User aborted the connection process")
                         Return Nothing
                     End If
                     Dim isExist As Boolean
@@ -1350,11 +1350,11 @@ Public Class HttpRequestManager
                     End If
                 End If
             Else
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "Unable to get server version", url, fileUrl)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "Unable to get server version", url, fileUrl)
                 Throw New Exception("Could not connect to the SharePoint site.")
             End If
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", ex.Message, url, fileUrl)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", ex.Message, url, fileUrl)
             errorMessage = ex.Message
             If errorMessage.Contains("--->") Then
                 ' Keeps the text after the first "--->" marker. "Outer ---> Inner" gives " Inner",
@@ -1385,15 +1385,15 @@ Public Class HttpRequestManager
             ' SharePointType.
             If _sharepointAuthenticationType = SPVersionFamily.SharePoint2013 Then
                 If woInstance.Version.Major > 15 Then
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "SharePoint Online")
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "SharePoint Online")
                     _sharePointType = SharePointType.SharePointOnline
                 Else
                     _sharePointType = SharePointType.SharePointOnPremise
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "SharePoint On-premise")
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect", "SharePoint On-premise")
                 End If
             End If
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect - Online check", ex.Message, url, fileUrl)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "Connect - Online check", ex.Message, url, fileUrl)
         End Try
 
         Return woInstance
@@ -1422,7 +1422,7 @@ Public Class HttpRequestManager
             httpWebRequest = CType(Net.WebRequest.Create(siteUrl), Net.HttpWebRequest)
             Select Case Me.AuthenticationType
                 Case WindowsAuthenticationType.Negotiate
-                    userAgent = Logging.ErrorLog.ActiveErrorLogWriter.ProductName & "/" & Logging.ErrorLog.ActiveErrorLogWriter.ProductVersion
+                    userAgent = Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ProductName & "/" & Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ProductVersion
                     credentialCache.Add(New Uri(siteUrl), "Negotiate", DirectCast(_credentials, NetworkCredential))
                     httpWebRequest.Credentials = credentialCache
                     httpWebRequest.PreAuthenticate = True
@@ -1430,25 +1430,25 @@ Public Class HttpRequestManager
                     ' later requests reuse the authenticated connection.
                     httpWebRequest.UnsafeAuthenticatedConnectionSharing = True
                 Case WindowsAuthenticationType.Basic
-                    userAgent = Logging.ErrorLog.ActiveErrorLogWriter.ProductName & "/" & Logging.ErrorLog.ActiveErrorLogWriter.ProductVersion
+                    userAgent = Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ProductName & "/" & Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ProductVersion
                     credentialCache.Add(New Uri(siteUrl), "Basic", DirectCast(_credentials, NetworkCredential))
                     httpWebRequest.Credentials = credentialCache
                     httpWebRequest.PreAuthenticate = True
                 Case WindowsAuthenticationType.Ntlm
-                    userAgent = Logging.ErrorLog.ActiveErrorLogWriter.ProductName & "/" & Logging.ErrorLog.ActiveErrorLogWriter.ProductVersion
+                    userAgent = Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ProductName & "/" & Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ProductVersion
                     credentialCache.Add(New Uri(siteUrl), "NTLM", DirectCast(_credentials, NetworkCredential))
                     httpWebRequest.Credentials = credentialCache
                     ' NTLM authenticates per connection, so it is not pre-authenticated.
                     httpWebRequest.PreAuthenticate = False
                     httpWebRequest.UnsafeAuthenticatedConnectionSharing = True
                 Case WindowsAuthenticationType.Digest
-                    userAgent = Logging.ErrorLog.ActiveErrorLogWriter.ProductName & "/" & Logging.ErrorLog.ActiveErrorLogWriter.ProductVersion
+                    userAgent = Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ProductName & "/" & Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ProductVersion
                     credentialCache.Add(New Uri(siteUrl), "Digest", DirectCast(_credentials, NetworkCredential))
                     httpWebRequest.Credentials = credentialCache
                     httpWebRequest.PreAuthenticate = True
                 Case Else
                     httpWebRequest.Credentials = _credentials
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "No pre-authentication authentication type")
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "No pre-authentication authentication type")
             End Select
 
             httpWebRequest.Method = "HEAD"
@@ -1473,12 +1473,12 @@ Public Class HttpRequestManager
                             isaCookieContainer.SetCookies(_RequestedTargetRootUri, cookie)
                         End If
                     Catch ex As Exception
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", ex.Message)
+                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", ex.Message)
                     End Try
 
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", cookie)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", cookie)
                 Else
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "Unable to get header Set-Cookie")
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "Unable to get header Set-Cookie")
                 End If
             End If
         Catch ex As Net.WebException
@@ -1501,23 +1501,23 @@ Public Class HttpRequestManager
                                         cookie = cookie.Split(New Char() {";"c})(0)
                                         isaCookieContainer.SetCookies(_RequestedTargetRootUri, cookie)
                                     Catch ex1 As Exception
-                                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", ex1.Message)
+                                        Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", ex1.Message)
                                     End Try
-                                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", cookie)
+                                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", cookie)
                                 Else
-                                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "Unable to get header Set-Cookie")
+                                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "Unable to get header Set-Cookie")
                                 End If
                             End If
                         End If
                     End If
                 Catch ex1 As Exception
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "On processing error response", ex1.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "On processing error response", ex1.Message)
                 End Try
             Else
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "Error response is null", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", "Error response is null", ex.Message)
             End If
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetISAAuthentiatedCookie", ex.Message)
         Finally
             If Not webResponse Is Nothing Then
                 webResponse.Close()
@@ -1608,25 +1608,25 @@ Public Class HttpRequestManager
                         _returnStream.Position = 0
                     End If
                 Else
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument", "response stream is null")
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument", "response stream is null")
                 End If
             Else
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument", "response is null")
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument", "response is null")
             End If
         Catch ex As Net.WebException
             If Not ex.Response Is Nothing Then
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-Headers", ex.Message, ex.Response.Headers.ToString)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-Headers", ex.Message, ex.Response.Headers.ToString)
             Else
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-web exception", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-web exception", ex.Message)
             End If
             If Not ex.InnerException Is Nothing Then
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-Web inner exception", ex.InnerException.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-Web inner exception", ex.InnerException.Message)
                 If Not ex.InnerException.InnerException Is Nothing Then
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-web-inner-inner", ex.InnerException.InnerException)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-web-inner-inner", ex.InnerException.InnerException)
                 End If
             End If
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-exception", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "DownloadDocument-exception", ex.Message)
         Finally
             If Not webresponse Is Nothing Then
                 webresponse.Close()
@@ -1705,19 +1705,19 @@ Public Class HttpRequestManager
         Catch ex As Net.WebException
             returnValue = False
             If Not ex.Response Is Nothing Then
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument-Headers", ex.Message, ex.Response.Headers.ToString)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument-Headers", ex.Message, ex.Response.Headers.ToString)
             Else
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument-web exception", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument-web exception", ex.Message)
             End If
             If Not ex.InnerException Is Nothing Then
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument-Web inner exception", ex.InnerException.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument-Web inner exception", ex.InnerException.Message)
                 If Not ex.InnerException.InnerException Is Nothing Then
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument-web-inner-inner", ex.InnerException.InnerException)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument-web-inner-inner", ex.InnerException.InnerException)
                 End If
             End If
         Catch ex As Exception
             returnValue = False
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "UploadDocument", ex.Message)
         Finally
             putHttpWebRequest = Nothing
             postHttpWebRequest = Nothing
@@ -1785,7 +1785,7 @@ Public Class HttpRequestManager
                 _cookieContainer.Add(cookies)
             End If
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "CheckPeristentFederatedSession", errorMessage, ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "CheckPeristentFederatedSession", errorMessage, ex.Message)
         End Try
         Return isAuthenticated
     End Function
@@ -1821,7 +1821,7 @@ Public Class HttpRequestManager
             defaults.XmlResolver = Nothing
             defaults.LoadXml(content)
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "FetchDefaults", ex.Message, list.AbsoluteUrl)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "FetchDefaults", ex.Message, list.AbsoluteUrl)
             defaults = Nothing
         End Try
         Return defaults
@@ -1850,7 +1850,7 @@ Public Class HttpRequestManager
             infoResponse = CType(infoRequest.GetResponse(), Net.HttpWebResponse)
             Return True
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "IsSharePoint", ex.Message, fileUrl)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "IsSharePoint", ex.Message, fileUrl)
             Return False
         Finally
             If infoResponse IsNot Nothing Then
@@ -1919,7 +1919,7 @@ Public Class HttpRequestManager
                     url = url.Substring(0, url.LastIndexOf("/"c))
                 End If
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetManagementUrl-targetUrl", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetManagementUrl-targetUrl", ex.Message)
             End Try
             Select Case managementName
                 Case SPWebServiceManagementName.Site
@@ -1964,7 +1964,7 @@ Public Class HttpRequestManager
                     url &= "/_vti_bin/copy.asmx"
             End Select
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetManagementUrl", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetManagementUrl", ex.Message)
         End Try
 
         Return url
@@ -2034,7 +2034,7 @@ Public Class HttpRequestManager
             strResponse = strResponse.Substring(strResponse.IndexOf("vti_buildversion"))
             strResponse = strResponse.Substring(strResponse.IndexOf("|") + 1)
             If Not String.IsNullOrEmpty(strResponse) Then
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetServerVersion", strResponse.Trim)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(HttpRequestManager), "GetServerVersion", strResponse.Trim)
             End If
 
             Dim serverVersionSegments() As String = strResponse.Split("."c)
@@ -2084,7 +2084,7 @@ Public Class HttpRequestManager
 
         Catch ex As Exception
             returnValue = False
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(RpcRequestManager), "MakePost", url, ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(RpcRequestManager), "MakePost", url, ex.Message)
 
         Finally
 
@@ -2211,16 +2211,16 @@ Public Class HttpRequestManager
                         If Me.AuthenticationMode = AuthenticationMode.Forms Then
                             documentWebRequest.UseDefaultCredentials = False
                         Else
-                            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(RpcRequestManager), "CreateWebRequest", "No specific authentication", Me.AuthenticationType.ToString())
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(RpcRequestManager), "CreateWebRequest", "No specific authentication", Me.AuthenticationType.ToString())
                             documentWebRequest.Credentials = _credentials
                         End If
 
                 End Select
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(RpcRequestManager), "CreateWebRequest", "Setting properties based on authentication methods", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(RpcRequestManager), "CreateWebRequest", "Setting properties based on authentication methods", ex.Message)
             End Try
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(RpcRequestManager), "CreateWebRequest", ex.Message)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(RpcRequestManager), "CreateWebRequest", ex.Message)
             Throw New Exception(ex.Message)
         Finally
             ' Runs on every exit path, so cookies and the forms header are attached even when

@@ -4,9 +4,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
     ''' Represents the class which is used to retrieve inventory information.
     ''' </summary>
     Public Class InventoryRequestResult
+        Inherits RequestResult
 
         ''' <summary>
-        ''' This class does not inherit RequestResult. Each constructor fills only some fields. The
+        ''' Each constructor fills only some fields. The
         ''' rest keep the defaults: 0, Nothing or False.
         ''' </summary>
         Private _objectType As Integer

@@ -356,7 +356,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Else
                     ' location is inserted as given, so callers pass text that already fits a
                     ' query string. o=xml asks for the XML form that ParseXmlDocument reads.
-                    Dim requestUrl As String = String.Format("{0}?{1}", HttpRequestManager.GetResource(String.Empty, HttpRequestManager.ResourceType.GeoLocation), String.Concat("q=", location, "&o=xml&key=", key))
+                    Dim requestUrl As String = String.Format("{0}?{1}", HttpRequestManager.GetManagementUrl(String.Empty, HttpRequestManager.SPWebServiceManagementName.GeoLocation), String.Concat("q=", location, "&o=xml&key=", key))
                     Dim XmlDoc As XmlDocument = Me.MakeRequest(requestUrl, errorMessage)
                     If XmlDoc Is Nothing Then
                         coordinates = ""
@@ -394,7 +394,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' The point text is in longitude-latitude order, but the service path takes
                     ' latitude first. "POINT (-122.1 47.6)" builds GeoLocation resource +
                     ' "47.6,-122.1?o=xml&key=K".
-                    Dim requestUrl As String = String.Format("{0}{1},{2}", HttpRequestManager.GetResource(String.Empty, HttpRequestManager.ResourceType.GeoLocation), locationArray(1), String.Concat(locationArray(0), "?o=xml&key=", key))
+                    Dim requestUrl As String = String.Format("{0}{1},{2}", HttpRequestManager.GetManagementUrl(String.Empty, HttpRequestManager.SPWebServiceManagementName.GeoLocation), locationArray(1), String.Concat(locationArray(0), "?o=xml&key=", key))
                     Dim XmlDoc As XmlDocument = Me.MakeRequest(requestUrl, errorMessage)
                     If XmlDoc Is Nothing Then
                         address = ""
@@ -629,7 +629,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ' BuildSearchQuery has to run first. The resulting searchQuery text is used as the
                 ' complete request URL.
                 sender.SearchQuery.BuildSearchQuery()
-                SendRestRequestManager(sender.SearchQuery.searchQuery.ToString())
+                SendRestRequestManager(sender.SearchQuery.XmlString.ToString())
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("RestRequestManager", "CollectSearchResult", ex.Message)
             End Try

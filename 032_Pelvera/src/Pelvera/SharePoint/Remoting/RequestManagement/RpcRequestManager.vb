@@ -1666,7 +1666,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Case Else
                         ' Sets userAgent only if the authentication
                         ' will be done using client application profile
-                        If requestManager.AuthenticationMode = Shell.AuthenticationMode.Forms Then
+                        If requestManager.AuthenticationMode = AuthenticationManagement.AuthenticationMode.Forms Then
                             userAgent = ErrorLog.ActiveErrorLogWriter.ProductName & "/" & ErrorLog.ActiveErrorLogWriter.ProductVersion
                             request.PreAuthenticate = True
                             request.UseDefaultCredentials = False
@@ -1759,7 +1759,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Public Function CreateRpcRequest(ByVal siteUrl As String, ByVal userAgent As String, ByVal allowWriteStreamBuffering As Boolean, ByVal endPointRpcUrl As String) As HttpWebRequest
             Dim request As HttpWebRequest = Nothing
             Dim cacheCredential As CredentialCache = Nothing
-            Dim authMode As Shell.AuthenticationMode
+            Dim authMode As AuthenticationManagement.AuthenticationMode
             Try
                 request = CType(WebRequest.Create(siteUrl & endPointRpcUrl), HttpWebRequest)
                 request.ContentType = "application/x-www-form-urlencoded"
@@ -1793,7 +1793,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     request.PreAuthenticate = True
                                 Case Else
                                     authMode = requestManager.AuthenticationMode
-                                    If authMode = Shell.AuthenticationMode.Forms Then
+                                    If authMode = AuthenticationManagement.AuthenticationMode.Forms Then
                                         ' In Forms mode, no Windows credentials are attached.
                                         request.UseDefaultCredentials = False
                                     Else

@@ -7,7 +7,7 @@ Imports Pelvera.Windows.Application.Logging
 Namespace Pelvera.SharePoint.Remoting.RequestManagement
     Partial Public Class SoapRequestManager
 
-        Partial Private Class p
+        Partial Private Class SearchListItemCollector
 
             Private EpQHT As ISearchCollectRequest
             Private adx As HttpRequestManager

@@ -6,7 +6,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
     Partial Public Class SoapRequestManager
 
 
-        Partial Private Class p
+        Partial Private Class SearchListItemCollector
 
             Private Sub sUPgeZ(ByVal searchResult As String)
                 Try

@@ -19,7 +19,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Friend zu As DateTime = Date.Now
         Private y9Vwf As System.Net.ICredentials
         Private zv As HttpRequestManager
-        Private zx As New Dictionary(Of Guid, QLS1jZ)
+        Private zx As New Dictionary(Of Guid, ListItemCollector)
         Private zy As Integer = 0
         Private zz As Integer = 0
         Private aaa As Integer = 0
@@ -34,16 +34,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' once.
         ''' </summary>
         Friend Sub aaw(ByVal request As IMemberCollectRequest, ByVal includeGroups As Boolean)
-            Dim users As Xml.XmlElement = Nothing
-            Dim groups As Xml.XmlElement = Nothing
-            Dim groupUsers As Xml.XmlElement = Nothing
+            Dim users As System.Xml.XmlElement = Nothing
+            Dim groups As System.Xml.XmlElement = Nothing
+            Dim groupUsers As System.Xml.XmlElement = Nothing
             Dim groupUserLists As New List(Of XmlElement)
 
             Dim service As UserGroupManagement.UserGroup = Nothing
 
             Try
                 service = New UserGroupManagement.UserGroup
-                service.Url = HttpRequestManager.AwVhNZ(request.Url, HttpRequestManager.iavSvZ.UserGroup)
+                service.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 service.Credentials = Me.Credentials
                 Me.zv.AssociateCredentialConfiguration(service, request.Url)
 
@@ -51,14 +51,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ' is set. Role lists the users of the named role, plus its groups when
                 ' includeGroups is set. User lists the users of the group named request.Name.
                 Select Case request.Type
-                    Case MemberCollectRequest.RequestType.Group
+                    Case DefinitionType.Web
                         users = service.GetUserCollectionFromWeb
                         If includeGroups Then
                             groups = service.GetGroupCollectionFromWeb
                             ' Groups are read from the children of the response's first child. A
                             ' missing response or an empty wrapper skips the per-group calls.
                             If Not (groups Is Nothing OrElse groups.FirstChild Is Nothing OrElse groups.FirstChild.ChildNodes Is Nothing) Then
-                                For Each groupNode As Xml.XmlNode In groups.FirstChild.ChildNodes
+                                For Each groupNode As System.Xml.XmlNode In groups.FirstChild.ChildNodes
                                     ' This makes one extra service call per site group. A group
                                     ' node without a Name attribute raises a non-SOAP exception
                                     ' that is not caught here.
@@ -69,16 +69,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 Next
                             End If
                         End If
-                    Case MemberCollectRequest.RequestType.Role
+                    Case DefinitionType.RoleDefinition
                         users = service.GetUserCollectionFromRole(request.Name)
                         If includeGroups Then
                             groups = service.GetGroupCollectionFromRole(request.Name)
                         End If
-                    Case MemberCollectRequest.RequestType.User
+                    Case DefinitionType.SharePointGroup
                         users = service.GetUserCollectionFromGroup(request.Name)
                 End Select
             Catch soapEx As SoapException
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectMember", request.Name, request.Type, soapEx.Detail.InnerText)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectMember", request.Name, request.Type, soapEx.Detail.InnerText)
                 Throw New RemotingException(soapEx.Detail.InnerText)
             Finally
                 If service Is Nothing = False Then
@@ -89,7 +89,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             If users Is Nothing = False Then
                 Try
-                    For Each user As Xml.XmlElement In CType(users.FirstChild, Xml.XmlElement).ChildNodes
+                    For Each user As System.Xml.XmlElement In CType(users.FirstChild, System.Xml.XmlElement).ChildNodes
                         ' Only the exact string "True" marks a domain group, reported as ADGroup.
                         ' A missing attribute or any other value, including "true", is reported as
                         ' User.
@@ -100,20 +100,20 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End If
                     Next
                 Catch ex As Exception
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectMember", "Dispatching members", request.Name, request.Type, ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectMember", "Dispatching members", request.Name, request.Type, ex.Message)
                 End Try
             End If
 
             If groups Is Nothing = False Then
                 Try
-                    For Each group As Xml.XmlElement In CType(groups.FirstChild, Xml.XmlElement).ChildNodes
+                    For Each group As System.Xml.XmlElement In CType(groups.FirstChild, System.Xml.XmlElement).ChildNodes
                         ' Groups are reported with their Name rather than a LoginName, typed as
                         ' SPgroup.
                         Dim result As New MemberCollectRequestResult(group.Attributes("ID").Value, group.Attributes("Name").Value, MemberCollectRequestResult.MemberType.SPgroup)
                         request.OnCollect(result)
                     Next
                 Catch ex As Exception
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectMember", "Dispatching Groups", request.Type, ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectMember", "Dispatching Groups", request.Type, ex.Message)
                 End Try
             End If
 
@@ -121,9 +121,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 ' Unlike the two blocks above, these loops have no Try. A member missing ID or
                 ' LoginName, or an exception thrown by OnCollect, propagates to the caller.
-                For Each groupUserList As Xml.XmlElement In groupUserLists
+                For Each groupUserList As System.Xml.XmlElement In groupUserLists
                     If groupUserList.FirstChild Is Nothing = False Then
-                        For Each member As Xml.XmlElement In CType(groupUserList.FirstChild, Xml.XmlElement).ChildNodes
+                        For Each member As System.Xml.XmlElement In CType(groupUserList.FirstChild, System.Xml.XmlElement).ChildNodes
                             If member.Attributes("IsDomainGroup") IsNot Nothing AndAlso member.Attributes("IsDomainGroup").Value = "True" Then
                                 request.OnCollect(New MemberCollectRequestResult(member.Attributes("ID").Value, member.Attributes("LoginName").Value, MemberCollectRequestResult.MemberType.ADGroup))
                             Else
@@ -142,7 +142,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim principals As PeopleManagement.PrincipalInfo() = Nothing
             Try
                 service = New PeopleManagement.People
-                service.Url = HttpRequestManager.AwVhNZ(CType(request, IRequest).Url, HttpRequestManager.iavSvZ.People)
+                service.Url = HttpRequestManager.GetManagementUrl(CType(request, IRequest).Url, HttpRequestManager.SPWebServiceManagementName.People)
                 service.Credentials = Me.Credentials
                 Me.zv.AssociateCredentialConfiguration(service, CType(request, IRequest).Url)
                 principals = service.SearchPrincipals(request.SearchText, request.MaxSearchResult, request.PrincipalType)
@@ -151,11 +151,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Dim count As Integer = principals.Length
                 For Each principal As PeopleManagement.PrincipalInfo In principals
                     Dim result As New PrincipalRequestResult(principal)
-                    result.ni = count
+                    result.Count = count
                     request.OnCollect(result)
                 Next
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectPrincipal", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectPrincipal", ex.Message)
             Finally
                 If service Is Nothing = False Then
                     service.Dispose()
@@ -172,6 +172,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Friend Sub New(ByVal manager As HttpRequestManager)
             Me.zv = manager
             Me.y9Vwf = zv.Credentials
+            ' The other SoapRequestManager files read the same manager and credentials under
+            ' these names.
+            Me._httpRequestManager = manager
+            Me.m_httpRequestManager = manager
+            Me.requestManager = manager
+            Me.httpManager = manager
+            Me.credentialInstance = manager.Credentials
+            Me.credentialsValue = manager.Credentials
         End Sub
 
 
@@ -181,16 +189,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim webNode As XmlNode = Nothing
             Try
                 webs = New Pelvera.SharePoint.Remoting.WebManagement.Webs
-                webs.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.Web)
+                webs.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Web)
                 webs.Credentials = Me.Credentials
                 Me.zv.AssociateCredentialConfiguration(webs, webUrl)
                 ' "." asks for the web at the service URL itself.
                 webNode = webs.GetWeb(".")
             Catch soapEx As SoapException
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteWeb", soapEx.Detail.InnerText)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteWeb", soapEx.Detail.InnerText)
                 Throw New System.ApplicationException(soapEx.Detail.InnerText)
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteWeb", ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteWeb", ex.Message)
                 Throw New RemotingException(String.Format("Unable to get the web object of '{0}' due to the following error:{1}{2}{3}", webUrl, vbNewLine, vbNewLine, ex.Message))
             Finally
                 If webs Is Nothing = False Then
@@ -211,7 +219,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' </summary>
         Public Function GetRemoteObject(ByVal url As String, ByRef type As RemoteObjectType) As IRemoteObject
             Dim connectMessage As String
-            Dim searcher As SPWeb.ab = Nothing
+            Dim searcher As SPWeb.ObjectSearchHandler = Nothing
             Dim web As SPWeb = Nothing
             connectMessage = ""
             type = RemoteObjectType.Unknown
@@ -223,7 +231,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 If Not (String.Compare(url, web.Url, True, CultureInfo.InvariantCulture) <> 0 AndAlso connectMessage <> "") Then
                     type = RemoteObjectType.Web
                 Else
-                    searcher = New SPWeb.ab(web, url)
+                    searcher = New SPWeb.ObjectSearchHandler(web, url)
                     searcher.Search(SearchType.Any)
                     type = searcher.SourceUrlType
                 End If
@@ -233,16 +241,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Case RemoteObjectType.Web
                         Return web
                     Case RemoteObjectType.List
-                        Return searcher.cxu
+                        Return searcher.SearchedListResult
                     Case RemoteObjectType.ListItem
-                        Return searcher.cxv
+                        Return searcher.SearchedListItemResult
                     Case RemoteObjectType.Folder
-                        Return searcher.GxUdFZ
+                        Return searcher.SearchedFolderResult
                     Case RemoteObjectType.File
-                        Return searcher.cxw
+                        Return searcher.SearchedFileResult
                 End Select
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteObject", url, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteObject", url, ex.Message)
             Finally
                 If web Is Nothing = False Then
                     web.Close()
@@ -262,9 +270,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                            ByRef type As RemoteObjectType) As IRemoteObject
             Dim message As String = ""
             type = RemoteObjectType.Unknown
-            Dim searcher As SPWeb.ab
+            Dim searcher As SPWeb.ObjectSearchHandler
             Try
-                searcher = New SPWeb.ab(list, url)
+                searcher = New SPWeb.ObjectSearchHandler(list, url)
                 searcher.Search(SearchType.Any)
                 type = searcher.SourceUrlType
                 Select Case type
@@ -273,16 +281,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Case RemoteObjectType.Web
                         Return list.ParentWeb
                     Case RemoteObjectType.List
-                        Return searcher.cxu
+                        Return searcher.SearchedListResult
                     Case RemoteObjectType.ListItem
-                        Return searcher.cxv
+                        Return searcher.SearchedListItemResult
                     Case RemoteObjectType.Folder
-                        Return searcher.GxUdFZ
+                        Return searcher.SearchedFolderResult
                     Case RemoteObjectType.File
-                        Return searcher.cxw
+                        Return searcher.SearchedFileResult
                 End Select
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteObject (List)", url, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetRemoteObject (List)", url, ex.Message)
             Finally
                 searcher = Nothing
             End Try
@@ -297,13 +305,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim homeAreaID As Guid = Guid.Empty
             Try
                 service = New Pelvera.SharePoint.Remoting.AreaManagement.AreaService
-                service.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.Area)
+                service.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Area)
                 service.Credentials = Me.Credentials
                 Me.zv.AssociateCredentialConfiguration(service, webUrl)
                 homeAreaID = service.GetHomeAreaID()
             Catch ex As Exception
                 homeAreaID = Guid.Empty
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetHomeAreaID", webUrl, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetHomeAreaID", webUrl, ex.Message)
             Finally
                 If service Is Nothing = False Then
                     service.Dispose()
@@ -339,13 +347,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 homeAreaID = Me.GetHomeAreaID(strWebUrl)
                 If homeAreaID.Equals(Guid.Empty) = False Then
                     service = New Pelvera.SharePoint.Remoting.AreaManagement.AreaService
-                    service.Url = HttpRequestManager.AwVhNZ(strWebUrl, HttpRequestManager.iavSvZ.Area)
+                    service.Url = HttpRequestManager.GetManagementUrl(strWebUrl, HttpRequestManager.SPWebServiceManagementName.Area)
                     service.Credentials = Me.Credentials
                     Me.zv.AssociateCredentialConfiguration(service, strWebUrl)
                     areaID = Me.abf(service, homeAreaID, strRelativeWebUrl)
                 End If
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetHomeAreaID", strWebUrl, ex.Message)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetHomeAreaID", strWebUrl, ex.Message)
             Finally
                 If service Is Nothing = False Then
                     service.Dispose()
@@ -362,7 +370,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 Try
                     service = New Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData
-                    service.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.SiteData)
+                    service.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.SiteData)
                     service.Credentials = Me.Credentials
                     Me.zv.AssociateCredentialConfiguration(service, webUrl)
                     ' GetWeb fills webmetadata through its ByRef first argument. Passing Nothing
@@ -371,7 +379,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Catch ex As Exception
                     ' On failure the caller receives Nothing rather than an exception.
                     webmetadata = Nothing
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetWebMetadata", webUrl)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetWebMetadata", webUrl)
                 End Try
             Finally
                 If service Is Nothing = False Then
@@ -391,7 +399,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 Try
                     service = New Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData
-                    service.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.SiteData)
+                    service.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.SiteData)
                     service.Credentials = Me.Credentials
                     Me.zv.AssociateCredentialConfiguration(service, webUrl)
                     ' GetList fills listmetadata by reference. Any failure returns Nothing and is
@@ -399,7 +407,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     service.GetList(listName, listmetadata, Nothing)
                 Catch ex As Exception
                     listmetadata = Nothing
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListMetadata", ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetListMetadata", ex.Message)
                 End Try
             Finally
                 If service Is Nothing = False Then
@@ -422,12 +430,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 Try
                     service = New Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData
-                    service.Url = HttpRequestManager.AwVhNZ(siteURL, HttpRequestManager.iavSvZ.SiteData)
+                    service.Url = HttpRequestManager.GetManagementUrl(siteURL, HttpRequestManager.SPWebServiceManagementName.SiteData)
                     service.Credentials = Me.Credentials
                     Me.zv.AssociateCredentialConfiguration(service, webURL)
                     service.GetSiteAndWeb(fileUrl, siteURL, webURL)
                 Catch ex As Exception
-                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetWebUrlFromUrl", ex.Message)
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetWebUrlFromUrl", ex.Message)
                     GetWebUrlFromUrl = False
                 End Try
             Finally
@@ -446,7 +454,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim service As Pelvera.SharePoint.Remoting.AreaManagement.AreaService = Nothing
             Try
                 service = New Pelvera.SharePoint.Remoting.AreaManagement.AreaService
-                service.Url = HttpRequestManager.AwVhNZ(CType(request, IRequest).Url, HttpRequestManager.iavSvZ.Area)
+                service.Url = HttpRequestManager.GetManagementUrl(CType(request, IRequest).Url, HttpRequestManager.SPWebServiceManagementName.Area)
                 service.Credentials = Me.Credentials
                 Me.zv.AssociateCredentialConfiguration(service, CType(request, IRequest).Url)
                 Dim topSiteUrl As String = SPSite.GetTopSiteUrl(CType(request, IRequest).Url, Me.zv)
@@ -463,10 +471,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Else
                 End If
             Catch soapEx As SoapException
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectArea", soapEx.Message, soapEx.Detail.InnerText, CType(request, IRequest).Url, request.AreaGuid)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectArea", soapEx.Message, soapEx.Detail.InnerText, CType(request, IRequest).Url, request.AreaGuid)
                 Throw New RemotingException("CollectArea failed", soapEx)
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectArea", ex.Message, CType(request, IRequest).Url, request.AreaGuid)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectArea", ex.Message, CType(request, IRequest).Url, request.AreaGuid)
             Finally
                 If service Is Nothing = False Then
                     service.Dispose()
@@ -480,18 +488,18 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim webCollection As XmlNode = Nothing
             Try
                 service = New Pelvera.SharePoint.Remoting.WebManagement.Webs
-                service.Url = HttpRequestManager.AwVhNZ(CType(request, IRequest).Url, HttpRequestManager.iavSvZ.Web)
+                service.Url = HttpRequestManager.GetManagementUrl(CType(request, IRequest).Url, HttpRequestManager.SPWebServiceManagementName.Web)
                 service.Credentials = Me.Credentials
                 Me.zv.AssociateCredentialConfiguration(service, CType(request, IRequest).Url)
                 webCollection = service.GetWebCollection()
                 If webCollection Is Nothing = False Then
-                    For Each webNode As Xml.XmlNode In webCollection
+                    For Each webNode As System.Xml.XmlNode In webCollection
                         ' A node missing Title or Url, or a failing OnCollect, is logged with the
                         ' node's XML and skipped, and the loop continues with the next web.
                         Try
                             request.OnCollect(New WebRequestResult(webNode.Attributes("Title").Value, webNode.Attributes("Url").Value))
                         Catch ex As Exception
-                            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
+                            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
                                                                              "CollectWeb-InnerLoop", _
                                                                              ex.Message, _
                                                                              webNode.OuterXml)
@@ -500,10 +508,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Else
                 End If
             Catch soapEx As SoapException
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectWeb", soapEx.Message, soapEx.Detail.InnerText, CType(request, IRequest).Url)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectWeb", soapEx.Message, soapEx.Detail.InnerText, CType(request, IRequest).Url)
                 Throw New RemotingException("CollectSubWebs failed", soapEx)
             Catch ex As Exception
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectWeb", ex.Message, CType(request, IRequest).Url)
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectWeb", ex.Message, CType(request, IRequest).Url)
                 Throw New RemotingException("CollectSubWebs failed", ex)
             Finally
                 If service Is Nothing = False Then

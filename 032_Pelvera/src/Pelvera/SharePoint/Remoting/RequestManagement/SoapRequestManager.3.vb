@@ -24,7 +24,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ' RemotingException.
             Try
                 webService = New Pelvera.SharePoint.Remoting.WebManagement.Webs
-                webService.Url = HttpRequestManager.AwVhNZ(request.Url, HttpRequestManager.iavSvZ.Web)
+                webService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.Web)
                 webService.Credentials = Credentials
 
                 zv.AssociateCredentialConfiguration(webService, request.Url)
@@ -105,7 +105,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Try
                 listService = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
-                listService.Url = HttpRequestManager.AwVhNZ(request.Url, HttpRequestManager.iavSvZ.List)
+                listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 listService.Credentials = Me.Credentials
                 zv.AssociateCredentialConfiguration(listService, request.Url)
                 listCollection = listService.GetListCollection()
@@ -136,7 +136,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             xmlWriter.Close()
                         End If
                     Else
-                        For Each listNode As Xml.XmlNode In listCollection
+                        For Each listNode As System.Xml.XmlNode In listCollection
                             Try
                                 serverTemplate = listNode.Attributes("ServerTemplate").Value
                                 request.OnCollect(New ListRequestResultEx(listNode))
@@ -149,7 +149,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Next
                     End If
                 Else
-                    For Each listNode As Xml.XmlNode In listCollection
+                    For Each listNode As System.Xml.XmlNode In listCollection
                         Try
                             ' This is checked before each list, so lists already reported stay
                             ' reported and the stop is logged once.
@@ -293,7 +293,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Try
                 listService = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
-                listService.Url = HttpRequestManager.AwVhNZ(request.Url, HttpRequestManager.iavSvZ.List)
+                listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 listService.Credentials = Me.Credentials
                 zv.AssociateCredentialConfiguration(listService, request.Url)
                 listCollection = listService.GetListCollection()
@@ -323,7 +323,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End If
 
                     Else
-                        For Each listNode As Xml.XmlNode In listCollection
+                        For Each listNode As System.Xml.XmlNode In listCollection
                             Try
                                 serverTemplate = listNode.Attributes("ServerTemplate").Value
                                 request.OnCollect(New InventoryRequestResult("", "", ""))
@@ -336,7 +336,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Next
                     End If
                 Else
-                    For Each listNode As Xml.XmlNode In listCollection
+                    For Each listNode As System.Xml.XmlNode In listCollection
                         Try
                             If (zv.CancelRequested) Then
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
@@ -447,7 +447,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Try
                 listService = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
-                listService.Url = HttpRequestManager.AwVhNZ(request.Url, HttpRequestManager.iavSvZ.List)
+                listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 listService.Credentials = Me.Credentials
                 zv.AssociateCredentialConfiguration(listService, request.Url)
 

@@ -7,8 +7,8 @@ Imports Microsoft.SharePoint.Client
 Namespace Pelvera.SharePoint.Remoting.RequestManagement
     Partial Public Class SoapRequestManager
 
-        Private zs As n
-        Private VCpRP As QLS1jZ
+        Private zs As ListItemCollectorCache
+        Private VCpRP As ListItemCollector
 
 #Region "Request - View Collection"
 
@@ -99,7 +99,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Dim extendedViewElement As XmlElement = Nothing
                     Dim viewElement As XmlElement = Nothing
 
-                    viewService.Url = HttpRequestManager.AwVhNZ(request.Url, HttpRequestManager.iavSvZ.View)
+                    viewService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.View)
                     viewService.Credentials = Credentials
                     Me.zv.AssociateCredentialConfiguration(viewService, request.Url)
                     viewCollectionNode = viewService.GetViewCollection(request.ListGuid.ToString())
@@ -158,9 +158,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Friend Sub CollectListItems(ByVal request As Pelvera.SharePoint.Remoting.RequestManagement.IListItemCollectRequest, _
                                     Optional ByVal includeDetails As Boolean = True, _
                                     Optional ByVal extendedResult As Boolean = False)
-            Dim collector As QLS1jZ = Nothing
+            Dim collector As ListItemCollector = Nothing
             Try
-                collector = New QLS1jZ(Me.zv, request, includeDetails, Nothing)
+                collector = New ListItemCollector(Me.zv, request, includeDetails, Nothing)
                 Me.VCpRP = collector
                 ' A pending cancel skips collection, but the collector is still disposed or kept
                 ' as below.
@@ -194,15 +194,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' to the collector.
         ''' </summary>
         Friend Sub CollectListItemsShared(ByVal request As Pelvera.SharePoint.Remoting.RequestManagement.IListItemCollectRequest)
-            Dim collector As QLS1jZ = Nothing
+            Dim collector As ListItemCollector = Nothing
 
             Try
                 ' One n instance is created on first use and reused by every shared collection.
                 ' Only the per-call collector is disposed.
                 If Me.zs Is Nothing Then
-                    Me.zs = New n(Me.zv)
+                    Me.zs = New ListItemCollectorCache(Me.zv)
                 End If
-                collector = New QLS1jZ(Me.zv, request, True, Me.zs)
+                collector = New ListItemCollector(Me.zv, request, True, Me.zs)
                 If Not Me.zv.CancelRequested Then
                     collector.Collect()
                 End If
@@ -244,7 +244,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 versionService = New Versions()
 
-                versionService.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.Version)
+                versionService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Version)
                 versionService.Credentials = Me.Credentials
                 Me.zv.AssociateCredentialConfiguration(versionService, webUrl)
                 versionsElement = versionService.GetVersions(fileUrl)
@@ -292,7 +292,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 versionService = New Versions()
 
-                versionService.Url = HttpRequestManager.AwVhNZ(request.Url, HttpRequestManager.iavSvZ.Version)
+                versionService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.Version)
                 versionService.Credentials = Credentials
                 Me.zv.AssociateCredentialConfiguration(versionService, request.Url)
                 versionsElement = versionService.GetVersions(request.RelativeUrl)
@@ -312,7 +312,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Try
                 If versionsElement IsNot Nothing Then
-                    Dim relativePath As String = HttpRequestManager.ir(request.RelativeUrl)
+                    Dim relativePath As String = HttpRequestManager.GetRelativeTreeLocation(request.RelativeUrl)
                     If relativePath.StartsWith(request.ServerRelativeUrl, StringComparison.InvariantCultureIgnoreCase) Then
                         relativePath = relativePath.Substring(request.ServerRelativeUrl.Length)
                     End If
@@ -332,7 +332,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Try
                         ' Editor and modified date per version come from a second query. If it
                         ' fails, the versions are still reported with the service's own values.
-                        listItemVersionsElement = abj(request.Url, request.ListGuid, request.ItemID, "_UIVersionString")
+                        listItemVersionsElement = CollectListItemFieldValue(request.Url, request.ListGuid, request.ItemID, "_UIVersionString")
 
                         If listItemVersionsElement IsNot Nothing Then
 
@@ -406,7 +406,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Dim rawEditor As String = versionDetails(versionLabel).Editor
 
                                     If (String.IsNullOrWhiteSpace(rawEditor) AndAlso properties IsNot Nothing AndAlso properties.ContainsKey("vti_modifiedby")) Then
-                                        rawEditor = HttpRequestManager.C5vhlZ(CStr(properties("vti_modifiedby")))
+                                        rawEditor = HttpRequestManager.ReturnLookupId(CStr(properties("vti_modifiedby")))
                                     End If
 
                                     ' createdBy gets the editor from the list item version, even

@@ -19,7 +19,7 @@ Partial Public Class SoapRequestManager
         Dim liversions As XmlElement = Nothing
 
         Dim listService As New Lists()
-        listService.Url = HttpRequestManager.ConstructWebUrl(request.Url, HttpRequestManager.WebServiceTypes.List)
+        listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
         listService.Credentials = Me.Credentials
         Me._httpRequestManager.AssociateCredentialConfiguration(listService, request.Url)
         Dim fn_UIVersionString As XmlNode
@@ -197,7 +197,7 @@ Partial Public Class SoapRequestManager
         Dim siteDataService As SiteData = Nothing
         Try
             siteDataService = New SiteData()
-            siteDataService.Url = HttpRequestManager.ConstructWebUrl(request.Url, HttpRequestManager.WebServiceTypes.SiteData)
+            siteDataService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.SiteData)
             siteDataService.Credentials = Me.Credentials
 
             Me._httpRequestManager.AssociateCredentialConfiguration(siteDataService, request.Url)
@@ -245,7 +245,7 @@ Partial Public Class SoapRequestManager
 
         Try
 
-            result = GetList(request.Url, request.ListGuid, "", False)
+            result = GetListXmlResult(request.Url, request.ListGuid, "", False)
 
             If result IsNot Nothing Then
 
@@ -332,12 +332,12 @@ Partial Public Class SoapRequestManager
         Dim attachmentCollection As XmlElement = Nothing
         Try
             listService = New Lists()
-            listService.Url = HttpRequestManager.ConstructWebUrl(request.Url, HttpRequestManager.WebServiceTypes.List)
+            listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
             listService.Credentials = Me.Credentials
             Me._httpRequestManager.AssociateCredentialConfiguration(listService, request.Url)
             ' An item ID of zero or less skips the request, so nothing is collected.
             If request.ListItemID > 0 Then
-                attachmentCollection = CType(listService.GetAttachmentCollection(request.ListGuid, request.ListItemID), XmlElement)
+                attachmentCollection = CType(listService.GetAttachmentCollection(request.ListGuid.ToString(), request.ListItemID), XmlElement)
             End If
         Catch ex As SoapException
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectAttachments", ex.Message)
@@ -386,7 +386,7 @@ Partial Public Class SoapRequestManager
         Dim roleList As XmlNode
         Try
             userGroupService = New UserGroupManagement.UserGroup()
-            userGroupService.Url = HttpRequestManager.ConstructWebUrl(request.Url, HttpRequestManager.WebServiceTypes.UserGroup)
+            userGroupService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
             userGroupService.Credentials = Me.Credentials
             Me._httpRequestManager.AssociateCredentialConfiguration(userGroupService, request.Url)
             ' 2007 and 2010 return base permissions with each role in one call. 2003 needs the
@@ -428,7 +428,7 @@ Partial Public Class SoapRequestManager
                 Dim permissionService As Permissions = New Permissions()
                 Try
 
-                    permissionService.Url = HttpRequestManager.ConstructWebUrl(request.Url, HttpRequestManager.WebServiceTypes.Permission)
+                    permissionService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.Permission)
                     permissionService.Credentials = Me.Credentials
                     Me._httpRequestManager.AssociateCredentialConfiguration(permissionService, request.Url)
                     ' Reads the permission collection of the current web.

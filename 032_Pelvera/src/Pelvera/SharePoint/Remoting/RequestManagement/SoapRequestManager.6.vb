@@ -20,7 +20,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim userGroupService As Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup = Nothing
             Try
                 userGroupService = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup()
-                userGroupService.Url = HttpRequestManager.GetServiceUrl(url, HttpRequestManager.Services.UserGroup)
+                userGroupService.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupService.Credentials = Me.Credentials
                 zv.AssociateCredentialConfiguration(userGroupService, url)
                 Dim xmlResult As XmlNode = userGroupService.GetRoleCollectionFromWeb()
@@ -41,7 +41,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim permissionService As New Pelvera.SharePoint.Remoting.PermissionManagement.Permissions()
 
             Try
-                permissionService.Url = HttpRequestManager.GetServiceUrl(url, HttpRequestManager.Services.Permission)
+                permissionService.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.Permission)
                 permissionService.Credentials = Me.Credentials
                 zv.AssociateCredentialConfiguration(permissionService, url)
 
@@ -133,7 +133,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Try
                 obj = New Pelvera.SharePoint.Remoting.ViewManagement.Views()
-                obj.Url = HttpRequestManager.GetServiceUrl(url, HttpRequestManager.Services.View)
+                obj.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.View)
                 obj.Credentials = Me.Credentials
                 zv.AssociateCredentialConfiguration(obj, url)
                 lresult = obj.GetView(listId.ToString, viewId.ToString)
@@ -169,7 +169,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim fldInfoAry As Pelvera.SharePoint.Remoting.CopyManagement.FieldInformation()
             Try
                 obj = New Pelvera.SharePoint.Remoting.CopyManagement.Copy()
-                obj.Url = HttpRequestManager.GetServiceUrl(url, HttpRequestManager.Services.Copy)
+                obj.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.Copy)
                 obj.Credentials = Me.Credentials
                 zv.AssociateCredentialConfiguration(obj, url)
 
@@ -223,7 +223,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Try
                 _lObj = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
-                _lObj.Url = HttpRequestManager.GetServiceUrl(url, HttpRequestManager.Services.List)
+                _lObj.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.List)
                 _lObj.Credentials = Me.zv.Credentials
                 zv.AssociateCredentialConfiguration(_lObj, url)
                 Dim xDoc As New XmlDocument()
@@ -304,7 +304,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End If
 
                 _lObj = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
-                _lObj.Url = HttpRequestManager.GetServiceUrl(url, HttpRequestManager.Services.List)
+                _lObj.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.List)
                 _lObj.Credentials = Me.Credentials
                 zv.AssociateCredentialConfiguration(_lObj, url)
 
@@ -455,7 +455,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim _siteData As Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData = Nothing
             Try
                 _siteData = New Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData()
-                _siteData.Url = HttpRequestManager.GetServiceUrl(url, HttpRequestManager.Services.SiteData)
+                _siteData.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.SiteData)
                 _siteData.Credentials = Me.Credentials
                 zv.AssociateCredentialConfiguration(_siteData, url)
                 Dim strweb As String

@@ -13,20 +13,26 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
 #Region "Implementation of Collector"
 
+#If False Then ' repeat of the declaration in SoapRequestManager.2/.4
         Private zv As HttpRequestManager
+#End If
 
-        Private VCpRP As Collector
+#If False Then ' repeat of the declaration in SoapRequestManager.2/.4
+        Private VCpRP As ListItemCollector
+#End If
 
-        Private zw As BatchCollector
+        Private zw As ListItemCollector
 
-        Private zx As Dictionary(Of Guid, Collector)
+#If False Then ' repeat of the declaration in SoapRequestManager.2/.4
+        Private zx As Dictionary(Of Guid, ListItemCollector)
+#End If
 
         Public Sub CleanupSuspendedCollector(ByVal collectorID As Guid)
             Try
 
                 If (zx.ContainsKey(collectorID)) Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CleanupSuspendedCollectors", "Cleaning up collector: ", collectorID.ToString())
-                    Dim currentCollector As Collector = zx(collectorID)
+                    Dim currentCollector As ListItemCollector = zx(collectorID)
                     ' The entry is removed before Dispose runs, so even if Dispose throws, zx no
                     ' longer holds the collector. The outer Catch only logs the failure.
                     zx.Remove(collectorID)
@@ -49,7 +55,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' Each Dispose has its own Try so one failing collector does not stop the rest
                     ' from being disposed. Clearing waits until after the loop, because changing a
                     ' Dictionary during For Each throws InvalidOperationException.
-                    For Each currentCollector As Collector In zx.Values
+                    For Each currentCollector As ListItemCollector In zx.Values
                         Try
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CleanupSuspendedCollectors", "Cleaning up collector: ", currentCollector.CollectorID.ToString())
                             currentCollector.Dispose()
@@ -138,13 +144,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ' from webUrl, and disposed in Finally.
                 lists = New Pelvera.SharePoint.Remoting.ListManagement.Lists
 
-                lists.Url = HttpRequestManager.GetFullWebUrl(
-                    webUrl, HttpRequestManager.SharePointService.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(
+                    webUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
                 Me.zv.AssociateCredentialConfiguration(lists, webUrl)
 
                 results = CType(lists.GetVersionCollection(listID.ToString(), CStr(itemID), viewFields),
-                                Xml.XmlElement)
+                                System.Xml.XmlElement)
 
             Catch soapEx As SoapException
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
@@ -180,13 +186,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 lists = New Pelvera.SharePoint.Remoting.ListManagement.Lists
 
-                lists.Url = HttpRequestManager.GetFullWebUrl(
-                    web.Url, HttpRequestManager.SharePointService.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(
+                    web.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Me.zv.Credentials
                 Me.zv.AssociateCredentialConfiguration(lists, web.Url)
 
                 Dim results As XmlElement = CType(lists.GetListContentTypes(listName, "0x1"),
-                    Xml.XmlElement)
+                    System.Xml.XmlElement)
                 Dim errorCount As Integer = 0
 
                 ' A missing Name or ID attribute throws outside the inner Try and ends the whole
@@ -197,7 +203,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                     Try
                         Dim contentTypeDetails As XmlElement = CType(lists.GetListContentType(listName.ToString(), contentTypeID),
-                            Xml.XmlElement)
+                            System.Xml.XmlElement)
                         ' contentTypes is appended to, never cleared or reassigned, so the caller
                         ' must supply a non-Nothing list.
                         contentTypes.Add(New SPContentType(contentTypeName, contentTypeID, contentTypeDetails, web))
@@ -244,12 +250,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 webs = New Pelvera.SharePoint.Remoting.WebManagement.Webs
 
-                webs.Url = HttpRequestManager.GetFullWebUrl(
-                    web.Url, HttpRequestManager.SharePointService.Web)
+                webs.Url = HttpRequestManager.GetManagementUrl(
+                    web.Url, HttpRequestManager.SPWebServiceManagementName.Web)
                 webs.Credentials = Me.zv.Credentials
                 Me.zv.AssociateCredentialConfiguration(webs, web.Url)
 
-                Dim results As XmlElement = CType(webs.GetContentTypes(), Xml.XmlElement)
+                Dim results As XmlElement = CType(webs.GetContentTypes(), System.Xml.XmlElement)
                 ' ctXml is replaced only after GetContentTypes succeeds. If that call throws, the
                 ' caller's ctXml is left as it was. If an exception escapes the loop, the closing
                 ' tag below is never appended.
@@ -261,7 +267,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                     Try
                         Dim contentTypeDetails As XmlElement = CType(webs.GetContentType(contentTypeID),
-                            Xml.XmlElement)
+                            System.Xml.XmlElement)
                         ' The same r instance goes to every SPContentType and keeps gaining text
                         ' after earlier ones are built.
                         contentTypes.Add(New SPContentType(contentTypeName, contentTypeID, contentTypeDetails, r, web))
@@ -312,8 +318,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 lists = New Pelvera.SharePoint.Remoting.ListManagement.Lists
 
-                lists.Url = HttpRequestManager.GetFullWebUrl(
-                    webUrl, HttpRequestManager.SharePointService.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(
+                    webUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
                 Me.zv.AssociateCredentialConfiguration(lists, webUrl)
 
@@ -357,8 +363,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 lists = New Pelvera.SharePoint.Remoting.ListManagement.Lists
 
-                lists.Url = HttpRequestManager.GetFullWebUrl(
-                    webUrl, HttpRequestManager.SharePointService.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(
+                    webUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
                 Me.zv.AssociateCredentialConfiguration(lists, webUrl)
 
@@ -402,8 +408,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 lists = New Pelvera.SharePoint.Remoting.ListManagement.Lists
 
-                lists.Url = HttpRequestManager.GetFullWebUrl(
-                    webUrl, HttpRequestManager.SharePointService.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(
+                    webUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
                 Me.zv.AssociateCredentialConfiguration(lists, webUrl)
 
@@ -466,12 +472,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 web = New Pelvera.SharePoint.Remoting.WebManagement.Webs
 
-                web.Url = HttpRequestManager.GetFullWebUrl(
-                    webUrl, HttpRequestManager.SharePointService.Web)
+                web.Url = HttpRequestManager.GetManagementUrl(
+                    webUrl, HttpRequestManager.SPWebServiceManagementName.Web)
                 web.Credentials = Credentials
                 Me.zv.AssociateCredentialConfiguration(web, webUrl)
 
-                result = CType(web.GetColumns(), Xml.XmlElement)
+                result = CType(web.GetColumns(), System.Xml.XmlElement)
             Catch soapEx As SoapException
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(
                     "SoapRequestManager",
@@ -500,8 +506,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 Dim lists = New Pelvera.SharePoint.Remoting.ListManagement.Lists
 
-                lists.Url = HttpRequestManager.GetFullWebUrl(
-                    webUrl, HttpRequestManager.SharePointService.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(
+                    webUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Me.zv.Credentials
                 Me.zv.AssociateCredentialConfiguration(lists, webUrl)
 
@@ -543,8 +549,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 lists = New Pelvera.SharePoint.Remoting.ListManagement.Lists
 
-                lists.Url = HttpRequestManager.GetFullWebUrl(
-                    weburl, HttpRequestManager.SharePointService.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(
+                    weburl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Me.zv.Credentials
                 Me.zv.AssociateCredentialConfiguration(lists, weburl)
 

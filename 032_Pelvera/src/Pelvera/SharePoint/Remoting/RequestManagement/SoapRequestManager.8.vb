@@ -34,7 +34,7 @@ Partial Public Class SoapRequestManager
         Try
 
             webPartManager = New WebPartPagesWebService
-            webPartManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.WebPart)
+            webPartManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.WebPart)
             webPartManager.Credentials = m_httpRequestManager.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(webPartManager, webUrl)
 
@@ -70,7 +70,7 @@ Partial Public Class SoapRequestManager
         ' Proxy setup is outside the Try, so a failure while building the URL or credentials
         ' reaches the caller. Only the service call below is caught.
         Dim webPartManager As WebPartPagesWebService = New WebPartPagesWebService
-        webPartManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.WebPart)
+        webPartManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.WebPart)
         webPartManager.Credentials = m_httpRequestManager.Credentials
         m_httpRequestManager.AssociateCredentialConfiguration(webPartManager, webUrl)
 
@@ -99,7 +99,7 @@ Partial Public Class SoapRequestManager
         Dim formsNode As XmlNode
         Try
             formsManager = New FormsManagement.Forms
-            formsManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.Forms)
+            formsManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Forms)
             formsManager.Credentials = m_httpRequestManager.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(formsManager, webUrl)
 
@@ -131,7 +131,7 @@ Partial Public Class SoapRequestManager
         Dim resultNode As XmlElement = Nothing
         Try
             webManager = New Webs
-            webManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.Web)
+            webManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Web)
             webManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(webManager, webUrl)
 
@@ -167,7 +167,7 @@ Partial Public Class SoapRequestManager
         Dim returnValue As Boolean = False
         Try
             listManager = New Lists
-            listManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.List)
+            listManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.List)
             listManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(listManager, webUrl)
 
@@ -194,7 +194,7 @@ Partial Public Class SoapRequestManager
         Try
 
             listManager = New Lists
-            listManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.List)
+            listManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.List)
             listManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(listManager, webUrl)
 
@@ -226,7 +226,7 @@ Partial Public Class SoapRequestManager
         Dim listResultSchema As ListResultSchema = Nothing
         Try
             listManager = New Lists
-            listManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.List)
+            listManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.List)
             listManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(listManager, webUrl)
 
@@ -259,7 +259,7 @@ Partial Public Class SoapRequestManager
         Dim listResultSchema As ListResultSchema = Nothing
         Try
             listManager = New Lists
-            listManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.List)
+            listManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.List)
             listManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(listManager, webUrl)
 
@@ -295,7 +295,7 @@ Partial Public Class SoapRequestManager
         Dim resultElement As XmlElement
         Try
             listManager = New Lists
-            listManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.List)
+            listManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.List)
             listManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(listManager, webUrl)
             itemNode = New XBatchListItem
@@ -338,7 +338,7 @@ Partial Public Class SoapRequestManager
         Dim resultElement As XmlElement
         Try
             listManager = New Lists
-            listManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.List)
+            listManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.List)
             listManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(listManager, webUrl)
 
@@ -372,7 +372,7 @@ Partial Public Class SoapRequestManager
         Dim folderNode As XBatchListItem = Nothing
         Try
             listManager = New Lists
-            listManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.List)
+            listManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.List)
             listManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(listManager, webUrl)
 
@@ -416,7 +416,7 @@ Partial Public Class SoapRequestManager
         Dim returnValue As String = String.Empty
         Try
             listManager = New Lists
-            listManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.List)
+            listManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.List)
             listManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(listManager, webUrl)
 
@@ -453,7 +453,7 @@ Partial Public Class SoapRequestManager
         Dim webManager As Webs = Nothing
         Try
             webManager = New Webs
-            webManager.Url = HttpRequestManager.GetServiceUrl(webUrl, HttpRequestManager.WebServiceType.Web)
+            webManager.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Web)
             webManager.Credentials = Me.Credentials
             m_httpRequestManager.AssociateCredentialConfiguration(webManager, webUrl)
 

@@ -13,7 +13,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' When acf is set, this collector may take over its field map (adv), lookup list (adu)
             ''' and field batches (dc5GX) instead of reading the list schema itself.
             ''' </summary>
-            Private acf As SoapRequestManager.n
+            Private acf As SoapRequestManager.ListItemCollectorCache
 
             Private EpQHT As IListItemCollectRequest
             Private acg As HttpRequestManager
@@ -154,7 +154,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me.acp Is Nothing AndAlso Not collectState.csj.ViewGuid.Equals(Guid.Empty) Then
                         Try
                             Me.aci = New ViewManagement.Views()
-                            aci.Url = HttpRequestManager.AwVhNZ(collectState.csj.Url, HttpRequestManager.iavSvZ.View)
+                            aci.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.View)
                             aci.Credentials = Me.acg.Credentials
                             Me.acg.AssociateCredentialConfiguration(aci, collectState.csj.Url)
                             acp = aci.GetView(collectState.csj.ListGuid.ToString(), collectState.csj.ViewGuid.ToString())("ViewFields")
@@ -184,7 +184,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' This proxy is kept. The asynchronous GetListItems calls and their
                         ' completion handler use it.
                         Me.ach = New ListManagement.Lists()
-                        ach.Url = HttpRequestManager.AwVhNZ(collectState.csj.Url, HttpRequestManager.iavSvZ.List)
+                        ach.Url = HttpRequestManager.GetManagementUrl(collectState.csj.Url, HttpRequestManager.SPWebServiceManagementName.List)
                         ach.Credentials = Me.acg.Credentials
                         acg.AssociateCredentialConfiguration(ach, collectState.csj.Url)
                         Dim listElement As XmlElement
@@ -242,7 +242,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             Me.XvBOXZ.Columns.Add(internalName)
                                             ' Lookups, and fields of the types iv accepts, are
                                             ' batched separately from the other fields.
-                                            If isLookup OrElse HttpRequestManager.iv(fieldType) Then
+                                            If isLookup OrElse HttpRequestManager.IsSupportedDeductFields(fieldType) Then
                                                 Me.adf.Add(internalName)
                                                 If hasFieldRef AndAlso Not String.IsNullOrEmpty(rowLookupFieldRef) Then
                                                     Me.adg.Add(internalName, rowLookupFieldRef)
@@ -277,7 +277,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                                 End If
                                             End If
                                             acx.Add(internalName, fieldType)
-                                            If isLookup OrElse HttpRequestManager.iv(fieldType) Then
+                                            If isLookup OrElse HttpRequestManager.IsSupportedDeductFields(fieldType) Then
                                                 Me.adf.Add(internalName)
                                                 If hasFieldRef AndAlso Not String.IsNullOrEmpty(schemaLookupFieldRef) Then
                                                     Me.adg.Add(internalName, schemaLookupFieldRef)
@@ -392,7 +392,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Else
                             ' Without ServerSettings, the site path is derived from the list's
                             ' root folder.
-                            Me.acz = HttpRequestManager.ir(listElement.Attributes("RootFolder").Value)
+                            Me.acz = HttpRequestManager.GetRelativeTreeLocation(listElement.Attributes("RootFolder").Value)
                         End If
                         ' Makes the folder site-relative. For example, "/sites/team/Docs/2024"
                         ' with acz "/sites/team" becomes "Docs/2024". The comparison ignores case.

@@ -28,7 +28,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 views = New Views()
                 ' The site URL is rewritten to the view service endpoint. The original URL is
                 ' still the key for the credential configuration below.
-                views.Url = HttpRequestManager.ReplaceSitesWithServices(listWebUrl, HttpRequestManager.ServiceType.View)
+                views.Url = HttpRequestManager.GetManagementUrl(listWebUrl, HttpRequestManager.SPWebServiceManagementName.View)
                 views.Credentials = Credentials
                 requestManager.AssociateCredentialConfiguration(views, listWebUrl)
                 doc = New XmlDocument()
@@ -84,7 +84,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
             Try
                 views = New Views()
-                views.Url = HttpRequestManager.ReplaceSitesWithServices(listWebUrl, HttpRequestManager.ServiceType.View)
+                views.Url = HttpRequestManager.GetManagementUrl(listWebUrl, HttpRequestManager.SPWebServiceManagementName.View)
                 views.Credentials = Credentials
                 requestManager.AssociateCredentialConfiguration(views, listWebUrl)
                 Dim viewXmlElement As XmlElement = XmlSerializationManager(Of ViewDescriptor).GetXmlNode(descriptor, "")
@@ -111,7 +111,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim deleteView As Boolean = False
             Try
                 views = New Views()
-                views.Url = HttpRequestManager.ReplaceSitesWithServices(listWebUrl, HttpRequestManager.ServiceType.View)
+                views.Url = HttpRequestManager.GetManagementUrl(listWebUrl, HttpRequestManager.SPWebServiceManagementName.View)
                 views.Credentials = Credentials
                 requestManager.AssociateCredentialConfiguration(views, listWebUrl)
                 ' Success is reported only as True. A SOAP failure is logged and rethrown as
@@ -136,7 +136,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim deleteList As Boolean = False
             Try
                 lists = New Lists()
-                lists.Url = HttpRequestManager.ReplaceSitesWithServices(listWebUrl, HttpRequestManager.ServiceType.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(listWebUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
                 requestManager.AssociateCredentialConfiguration(lists, listWebUrl)
                 lists.DeleteList(listName)
@@ -158,7 +158,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim createdList As XmlElement = Nothing
             Try
                 lists = New Lists()
-                lists.Url = HttpRequestManager.ReplaceSitesWithServices(listWebUrl, HttpRequestManager.ServiceType.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(listWebUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
                 requestManager.AssociateCredentialConfiguration(lists, listWebUrl)
                 createdList = lists.AddList(listName, listDescription, templateID)
@@ -179,7 +179,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim returnValue As String = String.Empty
             Try
                 lists = New Lists()
-                lists.Url = HttpRequestManager.ReplaceSitesWithServices(listWebUrl, HttpRequestManager.ServiceType.List)
+                lists.Url = HttpRequestManager.GetManagementUrl(listWebUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
                 requestManager.AssociateCredentialConfiguration(lists, listWebUrl)
                 lists.DeleteAttachment(listName, itemID, fileName)
@@ -203,11 +203,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         End Property
 
         ' Class used to collect the list item elements using the related web services.
-        Partial Private Class ListItemCollectionCollector
+        Partial Private Class ListItemCollector
             Implements IDisposable
 
             'Cacher instance used within the collector
-            Private cacheInstance As ListItemCacher
+            Private cacheInstance As ListItemCollectorCache
 
             'Interface that decides the elements to be collected
             Private itemCollectRequest As IListItemCollectRequest
@@ -290,7 +290,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' <summary>
             ''' Folders are collected by default. The cacher is optional and may be Nothing.
             ''' </summary>
-            Public Sub New(ByVal requestManager As HttpRequestManager, ByVal collectRequest As IListItemCollectRequest, Optional ByVal withFolders As Boolean = True, Optional ByVal cacher As ListItemCacher = Nothing)
+            Public Sub New(ByVal requestManager As HttpRequestManager, ByVal collectRequest As IListItemCollectRequest, Optional ByVal withFolders As Boolean = True, Optional ByVal cacher As ListItemCollectorCache = Nothing)
                 collectorGuid = Guid.NewGuid()
                 manager = requestManager
                 itemCollectRequest = collectRequest

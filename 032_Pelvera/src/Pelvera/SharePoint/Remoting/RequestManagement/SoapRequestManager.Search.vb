@@ -126,11 +126,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' rethrown.
         ''' </summary>
         Friend Sub CollectSearchResult(ByVal request As ISearchCollectRequest, Optional ByVal collectAll As Boolean = False)
-            Dim soapCollector As SoapRequestManager.p = Nothing
+            Dim soapCollector As SoapRequestManager.SearchListItemCollector = Nothing
             Dim restCollector As RestRequestManager = Nothing
             Try
                 If httpManager.VersionFamily <= SPVersionFamily.SharePoint2010 Then
-                    soapCollector = New SoapRequestManager.p(httpManager, request, collectAll)
+                    soapCollector = New SoapRequestManager.SearchListItemCollector(httpManager, request, collectAll)
                     activeSearchCollector = soapCollector
 
                     If Not httpManager.CancelRequested Then

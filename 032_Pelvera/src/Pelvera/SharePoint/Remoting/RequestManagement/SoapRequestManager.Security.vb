@@ -20,7 +20,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim roleInfo As XmlNode = Nothing
             Try
                 userGroupService = New UserGroup()
-                userGroupService.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.UserGroup)
+                userGroupService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupService.Credentials = Credentials
                 httpManager.AssociateCredentialConfiguration(userGroupService, webUrl)
                 Try
@@ -55,7 +55,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim permissionElement As XmlElement = Nothing
             Try
                 userGroupService = New UserGroup()
-                userGroupService.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.UserGroup)
+                userGroupService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupService.Credentials = Credentials
                 httpManager.AssociateCredentialConfiguration(userGroupService, webUrl)
                 userGroupService.RemoveRole(roleName)
@@ -81,7 +81,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim permissionElement As XmlElement = Nothing
             Try
                 userGroupService = New UserGroup()
-                userGroupService.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.UserGroup)
+                userGroupService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupService.Credentials = Credentials
                 httpManager.AssociateCredentialConfiguration(userGroupService, webUrl)
                 userGroupService.UpdateRoleDefInfo(oldRoleName, roleName, description, permissionMask)
@@ -102,7 +102,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim roles As XmlNode = Nothing
             Try
                 userGroupService = New UserGroup()
-                userGroupService.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.UserGroup)
+                userGroupService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupService.Credentials = Credentials
                 httpManager.AssociateCredentialConfiguration(userGroupService, webUrl)
                 ' The web's version, not webUrl, picks the call: the 2003 family uses
@@ -130,7 +130,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim permissionCollection As XmlNode = Nothing
             Try
                 permissionService = New Permissions()
-                permissionService.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.Permission)
+                permissionService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Permission)
                 permissionService.Credentials = Credentials
                 httpManager.AssociateCredentialConfiguration(permissionService, webUrl)
                 ' The object type "List" tells the Permissions service that listName names a list.
@@ -153,7 +153,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim usersElement As XmlElement = Nothing
             Try
                 userGroupService = New UserGroup()
-                userGroupService.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.UserGroup)
+                userGroupService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupService.Credentials = Credentials
                 httpManager.AssociateCredentialConfiguration(userGroupService, webUrl)
                 ' The descriptor is serialized and only its AddUserDescriptor/Users node is sent.
@@ -181,7 +181,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim groupElement As XmlElement = Nothing
             Try
                 userGroupService = New UserGroup()
-                userGroupService.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.UserGroup)
+                userGroupService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupService.Credentials = Credentials
                 httpManager.AssociateCredentialConfiguration(userGroupService, webUrl)
                 ' OwnerIsUser picks the owner type string, "user" or "group", which tells the
@@ -207,7 +207,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim userGroupService As UserGroup = Nothing
             Try
                 userGroupService = New UserGroup()
-                userGroupService.Url = HttpRequestManager.AwVhNZ(webUrl, HttpRequestManager.iavSvZ.UserGroup)
+                userGroupService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupService.Credentials = Credentials
                 httpManager.AssociateCredentialConfiguration(userGroupService, webUrl)
                 userGroupService.AddGroupToRole(roleName, groupName)

@@ -16,19 +16,19 @@ Imports Pelvera.SharePoint.Remoting.ViewManagement
 Namespace Pelvera.SharePoint.Remoting.RequestManagement
     <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Performance", "CA1035")> _
     Partial Public Class SoapRequestManager
-        Private collectionState As SoapRequestManager.n
+        Private collectionState As SoapRequestManager.ListItemCollectorCache
         Friend rootElement As XmlElement
         Friend currentListId As Guid
         Friend lastModified As Date
         Private credentialsValue As ICredentials
         Private httpManager As HttpRequestManager
-        Private currentListInfo As SoapRequestManager.QLS1jZ
+        Private currentListInfo As SoapRequestManager.ListItemCollector
         ''' <summary>
         ''' Set by CollectSearchResult on the SOAP path and never cleared there, so it keeps
         ''' pointing at the last such collector after collection ends.
         ''' </summary>
-        Private activeSearchCollector As SoapRequestManager.p
-        Private listInfoCache As Dictionary(Of Guid, SoapRequestManager.QLS1jZ)
+        Private activeSearchCollector As SoapRequestManager.SearchListItemCollector
+        Private listInfoCache As Dictionary(Of Guid, SoapRequestManager.ListItemCollector)
         Private currentCollection As Int32
         Private collectionStack As List(Of String)
         Private listItemRequest As IListItemCollectRequest

@@ -50,6 +50,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me.useExternalBase = extendedResult
                 Me.managedPropertyIdVsNames = New Dictionary(Of String, String)
                 Me.searchCompleted = New AutoResetEvent(False)
+                ' SoapRequestManager.11/.12.vb read the same request, manager and signal as EpQHT,
+                ' adx and aei.
+                Me.EpQHT = collectRequest
+                Me.adx = requestManager
+                Me.aei = Me.searchCompleted
             End Sub
 
             ''' <summary>
@@ -95,6 +100,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ' "X/_vti_bin/spsearch.asmx" below.
                     If collectRequest.SearchServiceType = Remoting.Search.SearchServiceType.EnterpriseSearch Then
                         Me.enterprisesearchService = New Pelvera.SharePoint.Remoting.EnterpriseSearchManagement.QueryService()
+                        Me.OdhI7Z = Me.enterprisesearchService
                         Me.enterprisesearchService.Url = collectRequest.Url & "/_vti_bin/search.asmx"
                         Me.enterprisesearchService.Credentials = Me.requestManager.Credentials
 
@@ -105,7 +111,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' The handler is attached before the first QueryAsync, so the completion
                         ' of that call is not missed.
                         AddHandler enterprisesearchService.QueryCompleted, New Pelvera.SharePoint.Remoting.EnterpriseSearchManagement.QueryCompletedEventHandler(AddressOf enterprisesearchService_QueryCompleted)
-                        Me.SendCollectSearchResultRequest(collectRequest.SearchQuery.QueryXml.ToString())
+                        Me.SendCollectSearchResultRequest(collectRequest.SearchQuery.XmlString.ToString())
                     Else
                         Me.standardSearchService = New Pelvera.SharePoint.Remoting.StandardSearchManagement.QueryService()
                         Me.standardSearchService.Url = collectRequest.Url & "/_vti_bin/spsearch.asmx"
@@ -114,7 +120,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me.requestManager.AssociateCredentialConfiguration(standardSearchService, collectRequest.Url)
 
                         AddHandler standardSearchService.QueryCompleted, New Remoting.StandardSearchManagement.QueryCompletedEventHandler(AddressOf standardSearchService_QueryCompleted)
-                        Me.SendCollectStandardSearchRequestResult(collectRequest.SearchQuery.QueryXml.ToString())
+                        Me.SendCollectStandardSearchRequestResult(collectRequest.SearchQuery.XmlString.ToString())
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectSearchResult", ex.Message)
@@ -152,7 +158,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me.requestManager.CancelRequested Then
                         Me.CancelCollect()
                     Else
-                        Me.SendCollectSearchResultRequest(Me.searchCollectRequest.SearchQuery.QueryXml.ToString())
+                        Me.SendCollectSearchResultRequest(Me.searchCollectRequest.SearchQuery.XmlString.ToString())
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "SendCollectSearchResultRequest", ex.Message)
@@ -167,7 +173,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If Me.requestManager.CancelRequested Then
                         Me.CancelCollect()
                     Else
-                        Me.SendCollectStandardSearchRequestResult(Me.searchCollectRequest.SearchQuery.QueryXml.ToString())
+                        Me.SendCollectStandardSearchRequestResult(Me.searchCollectRequest.SearchQuery.XmlString.ToString())
                     End If
                 Catch ex As Exception
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "SendCollectSearchResultRequest", ex.Message)

@@ -34,7 +34,7 @@ Public Class AddManagedPropertiesDialog
         Try
             ' Built-in names are checked only for versions up to MOSS2007. Later versions accept
             ' any non-blank name here.
-            If Me.webVersion <= SPVersionFamily.MOSS2007 Then
+            If Me.webVersion <= SPVersionFamily.SharePoint2007 Then
                 If Me.defaultColumnList.Count > 1 Then
                     For Each listValue As String In Me.defaultColumnList
                         If String.Compare(listValue, FieldNameTextBox.Text.Trim(), StringComparison.InvariantCultureIgnoreCase) = 0 Then
@@ -176,7 +176,7 @@ Public Class AddManagedPropertiesDialog
         ' Each time the dialog is shown, the type starts at "Text".
         Me.FieldTypeComboBox.Text = "Text"
         Try
-            For Each managedProperty As ManagedProperties In propertySettings.CustomProperties()
+            For Each managedProperty As ManagedProperties In propertySettings.CustomProperties
                 ' Entries with a null or empty name are not shown, so they are dropped on the next
                 ' save.
                 If Not String.IsNullOrEmpty(managedProperty.PropertyName) Then
@@ -205,7 +205,7 @@ Public Class AddManagedPropertiesDialog
             VariableRowIndex = 0
             ' This clears and refills the list returned by CustomProperties, in grid row order. If
             ' an exception is logged partway, that list keeps only the rows added so far.
-            Me.ManagedPropertiesList = propertySettings.CustomProperties()
+            Me.ManagedPropertiesList = propertySettings.CustomProperties
             Me.ManagedPropertiesList.Clear()
             For VariableRowIndex = 0 To Me.gridView.Rows.Count - 1
                 Me.ManagedPropertiesList.Add(New ManagedProperties(CStr(gridView.Rows(VariableRowIndex).Cells(0).Value), CStr(gridView.Rows(VariableRowIndex).Cells(1).Value)))

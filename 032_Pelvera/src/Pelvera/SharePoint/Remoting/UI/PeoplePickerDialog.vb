@@ -17,7 +17,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
         ''' change to a list view made from that path goes through Invoke, so it runs on the
         ''' control's thread whichever thread raised the event.
         ''' </summary>
-        Private WithEvents _processStatusUpdater As New ProcessStatusUpdater(False, ProcessStartThreadUsage.UseNewThread)
+        Private WithEvents _processStatusUpdater As New ProcessStatusUpdater(False, ProcessStartThreadUsage.CreateNewThreadEverytime)
 #End Region
 
         Private _AllowMultiSelect As Boolean = True

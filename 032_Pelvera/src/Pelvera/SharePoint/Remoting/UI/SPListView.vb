@@ -140,7 +140,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
             RaiseEvent Initialize(Me, New EventArgs)
         End Sub
 
-        Private Sub ClearAndLoadDefault()
+        Friend Sub ClearAndLoadDefault()
             ' Clear removes columns as well as items, so the Name column has to be added again. It
             ' becomes column 0, which shows node.Text.
             Clear()
@@ -338,7 +338,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                         ' Both values must parse as numbers, including currency and thousands
                         ' forms, for a numeric comparison. Then "9" sorts before "10", where text
                         ' order would put "10" first. Text-typed columns take this path too.
-                        If (Double.TryParse(SubItemX, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, x1) And (Double.TryParse(SubItemY, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, y1))) Then
+                        If (Double.TryParse(SubItemX, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture, x1) And (Double.TryParse(SubItemY, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture, y1))) Then
                             returnVal = x1.CompareTo(y1)
                         Else
                             ' If either value is not a number, a culture-sensitive text comparison

@@ -60,7 +60,7 @@ Public Class SPQueryControl
         End If
     End Function
 
-    Private Sub LoopSubNodes(ByVal myParent As SPQueryNode, ByVal parentElement As Xml.XmlElement)
+    Private Sub LoopSubNodes(ByVal myParent As SPQueryNode, ByVal parentElement As System.Xml.XmlElement)
         Dim outerXml As String = String.Empty
         ' Tag is compared as a string; nodes with any other Tag are skipped together with their
         ' children.

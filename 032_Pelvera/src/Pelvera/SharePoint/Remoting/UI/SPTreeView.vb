@@ -59,8 +59,8 @@ Namespace Pelvera.SharePoint.Remoting.UI
                     _SubView = value
                     If IsUpdationEnabled Then
                         _SubView.SmallImageList = Me.SPTreeViewImageList
-                        _SubView.ParentView = Me
-                        _SubView.ClearListView()
+                        _SubView.SPTreeView = Me
+                        _SubView.ClearAndLoadDefault()
                     End If
                 End If
             End Set
@@ -79,7 +79,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                 _SubView = value
                 If IsUpdationEnabled Then
                     _SubView.SmallImageList = Me.SPTreeViewImageList
-                    _SubView.ParentView = Me
+                    _SubView.SPTreeView = Me
                 End If
             End If
         End Sub
@@ -316,7 +316,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
 
 
                 Me.Nodes.Clear()
-                If IsUpdationEnabled Then Me.SubView.ClearListView()
+                If IsUpdationEnabled Then Me.SubView.ClearAndLoadDefault()
 
                 Me.Nodes.Add(libraryNode)
                 _rootLevel = SPTreeNodeType.Library
@@ -641,7 +641,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                                 processUpdater.OnProcessStatusUpdate(String.Concat("Loading folder '", targetUrl, "'"), counter / _folderNodeCount * 100)
                                 Me.Invoke(New AddTreeNodeDelegate(AddressOf parentNode.Nodes.Add), New Object() {folderNode})
                                 If IsUpdationEnabled Then
-                                    Me.SubView.AddNodeToListView(folderNode)
+                                    Me.SubView.AddNode(folderNode)
                                 End If
                             End If
                         Next
@@ -666,14 +666,14 @@ Namespace Pelvera.SharePoint.Remoting.UI
 
                         'Raise the event before loading the files
                         Dim beforeFilesLoad As New BeforeFilesLoadEventArgs
-                        Me.SubView.RaiseBeforeFilesLoadEvent(beforeFilesLoad)
+                        Me.SubView.OnBeforeFilesLoad(beforeFilesLoad)
 
                         ' Add columns info to the listview
-                        Dim columnEnumerator As IEnumerator = beforeFilesLoad.Columns.GetEnumerator()
+                        Dim columnEnumerator As IEnumerator = beforeFilesLoad.ColumnHeaders.GetEnumerator()
                         ' Handlers of BeforeFilesLoad can supply columns. Only SPColumnHeader
                         ' entries are used; anything else in Columns is ignored.
                         While columnEnumerator.MoveNext()
-                            If TypeOf columnEnumerator.Current Is SPColumnHeader Then Me.SubView.AddColumnHeader(CType(columnEnumerator.Current, SPColumnHeader))
+                            If TypeOf columnEnumerator.Current Is SPColumnHeader Then Me.SubView.AddColumn(CType(columnEnumerator.Current, SPColumnHeader))
                         End While
 
                         files = folder.Files
@@ -689,8 +689,8 @@ Namespace Pelvera.SharePoint.Remoting.UI
                             Dim metadata As New BeforeFileAddEventArgs(eachFile)
                             ' Each file's metadata comes from the BeforeFileAdd handlers. Whatever
                             ' MetadataTable they leave is shown as that file's row.
-                            Me.SubView.RaiseBeforeFileAddEvent(metadata)
-                            Me.SubView.AddNodeToListView(eachFileNode, metadata.MetadataTable)
+                            Me.SubView.OnBeforeFileAdd(metadata)
+                            Me.SubView.AddNode(eachFileNode, metadata.ColumnValues)
                         Next
                     Catch ex As Exception
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPTreeView", "LoadAllFiles", ex.Message)
@@ -864,14 +864,14 @@ Namespace Pelvera.SharePoint.Remoting.UI
                                 isRecursiveAllView = False
 
                                 Dim args As New ListChangeEventArgs(_libraryViewCollection)
-                                args.ParentView = Me.SubView
-                                args.BaseType = list.BaseType
-                                args.ListUrl = list.AbsoluteUrl
-                                args.ListTemplate = list.ServerTemplate
+                                args.CurrentSubView = Me.SubView
+                                args._baseType = list.BaseType
+                                args._listUrl = list.AbsoluteUrl
+                                args._listType = list.ServerTemplate
 
                                 RaiseEvent ListChange(Me, args)
-                                currentViewGuid = args.SelectedViewId
-                                isRecursiveAllView = args.IsRecursive
+                                currentViewGuid = args.SubViewID
+                                isRecursiveAllView = args.Recurse
                             End If
                         End If
 
@@ -940,7 +940,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                                     While Not treeNode Is Nothing
                                         bCounter += 1
                                         If _folderNodeCount > 0 Then processUpdater.OnProcessStatusUpdate("Loading '" & treeNode.Url & "'", bCounter / _folderNodeCount * 100)
-                                        Me.SubView.AddNodeToListView(treeNode)
+                                        Me.SubView.AddNode(treeNode)
                                         treeNode = CType(treeNode.NextNode, SPTreeNode)
                                     End While
                                 End If
@@ -977,7 +977,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                                 While Not treeNode Is Nothing
                                     bCounter += 1
                                     If _folderNodeCount > 0 Then processUpdater.OnProcessStatusUpdate(String.Concat("Loading '", treeNode.Url, "'"), bCounter / _folderNodeCount * 100)
-                                    Me.SubView.AddNodeToListView(treeNode)
+                                    Me.SubView.AddNode(treeNode)
                                     treeNode = CType(treeNode.NextNode, SPTreeNode)
                                 End While
                             End If
@@ -1154,7 +1154,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
 
             If Not node Is Nothing Then
                 If IsUpdationEnabled Then
-                    If Not mbooResumed Then Me.SubView.ClearListView()
+                    If Not mbooResumed Then Me.SubView.ClearAndLoadDefault()
                 End If
                 Try
                     Dim child As SPTreeNode = CType(node.FirstNode, SPTreeNode)
@@ -1207,7 +1207,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
             Dim formControl As Form = Me.FindForm()
             ' Create an instance of the Status update user interface with 
             ' user cancel enabled
-            processUpdater = New ProcessStatusUpdater(True, ProcessStartThreadUsage.CurrentThread)
+            processUpdater = New ProcessStatusUpdater(True, ProcessStartThreadUsage.ReuseExistingThreadAlways)
             formControl.Refresh()
             ' Start the update process for the root node. Passing the form
             ' object just for fit and finishing purposes
@@ -1296,7 +1296,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                     Parent.Invoke(New AddTreeNodeDelegate(AddressOf _parentNode.Nodes.Add), New Object() {_node})
 
                     If Parent.IsUpdationEnabled Then
-                        Parent.SubView.AddNodeToListView(_node)
+                        Parent.SubView.AddNode(_node)
                     End If
                 Catch ex As Exception
                     MessageBox.Show(ex.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1366,7 +1366,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                     Parent.Invoke(New AddTreeNodeDelegate(AddressOf _parentNode.Nodes.Add), New Object() {_node})
 
                     If Parent.IsUpdationEnabled Then
-                        Parent.SubView.AddNodeToListView(_node)
+                        Parent.SubView.AddNode(_node)
                     End If
                 Catch ex As Exception
                     MessageBox.Show(ex.Message, ErrorLog.ActiveErrorLogWriter.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1471,7 +1471,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                         ' output, so every list is added.
                         If Me.parent.mbooSmartBinding Then
                             If Me.parent.EnumerationLevel > SPTreeNodeType.Library Then parent.Invoke(New AddTreeNodeDelegate(AddressOf _parentNode.Nodes.Add), New Object() {treeNode})
-                            If Me.parent.IsUpdationEnabled Then Me.parent.SubView.AddNodeToListView(treeNode)
+                            If Me.parent.IsUpdationEnabled Then Me.parent.SubView.AddNode(treeNode)
 
                         Else
                             parent.Invoke(New AddTreeNodeDelegate(AddressOf _parentNode.Nodes.Add), New Object() {treeNode})
@@ -1611,7 +1611,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                                     ' an apostrophe still forms a valid DataTable filter literal.
                                     Dim headers() As DataRow = dtMetadataSchema.Select("InternalName = '" + col.ColumnName.Replace("'", "''") + "'")
                                     If headers.Length > 0 Then
-                                        parent.SubView.AddColumnHeader(New SPColumnHeader(CStr(headers(0).Item("DisplayName")), 100, SPFieldType.Text))
+                                        parent.SubView.AddColumn(New SPColumnHeader(CStr(headers(0).Item("DisplayName")), 100, SPFieldType.Text))
                                     End If
                                 Catch ex As Exception
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPTreeView.ListItemHandler", "OnCollect", "Adding headers to subview", ex.Message)
@@ -1639,7 +1639,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                             Dim drMetadata As DataRow = dtMetadata.Rows(0)
 
                             parent.Invoke(New AddTreeNodeDelegate(AddressOf _parentNode.Nodes.Add), New Object() {treeNode})
-                            If parent.IsUpdationEnabled Then parent.SubView.AddNodeToListView(treeNode, drMetadata.ItemArray)
+                            If parent.IsUpdationEnabled Then parent.SubView.AddNode(treeNode, drMetadata.ItemArray)
                         End If
                     Else
                         If parent.EnumerationLevel >= SPTreeNodeType.File Then
@@ -1661,7 +1661,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
                             ' become tree nodes. Without binding, they are added to the tree
                             ' instead.
                             If parent.mbooSmartBinding Then
-                                parent.SubView.AddNodeToListView(treeNode, drMetadata.ItemArray)
+                                parent.SubView.AddNode(treeNode, drMetadata.ItemArray)
                             Else
                                 parent.Invoke(New AddTreeNodeDelegate(AddressOf _parentNode.Nodes.Add), New Object() {treeNode})
                             End If
@@ -1807,9 +1807,9 @@ Namespace Pelvera.SharePoint.Remoting.UI
                     bFirstload = False
                     parent.SubView.Columns.Clear()
                     parent.SubView.Items.Clear()
-                    parent.SubView.AddColumnHeader(New SPColumnHeader("Title", 150, SPFieldType.Text))
-                    parent.SubView.AddColumnHeader(New SPColumnHeader("Path", 150, SPFieldType.Text))
-                    parent.SubView.AddColumnHeader(New SPColumnHeader("Modified Date", 150, SPFieldType.Text))
+                    parent.SubView.AddColumn(New SPColumnHeader("Title", 150, SPFieldType.Text))
+                    parent.SubView.AddColumn(New SPColumnHeader("Path", 150, SPFieldType.Text))
+                    parent.SubView.AddColumn(New SPColumnHeader("Modified Date", 150, SPFieldType.Text))
 
                 End If
                 Dim node As SPTreeNode = Nothing
@@ -1886,7 +1886,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
 
                             ' Search results go only to the list view, and only when one is bound.
                             ' The row supplies path and modified date to follow the title column.
-                            If parent.mbooSmartBinding Then parent.SubView.AddNodeToListView(node, New String() {searchResult.Path, searchResult.ModifiedDate})
+                            If parent.mbooSmartBinding Then parent.SubView.AddNode(node, New String() {searchResult.Path, searchResult.ModifiedDate})
 
                             ' Check user cancel while loading search results
                             If parent.processUpdater.IsCancelRequested Then parent.processUpdater.CancelProcess()

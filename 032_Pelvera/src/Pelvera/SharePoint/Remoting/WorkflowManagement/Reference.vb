@@ -14,7 +14,7 @@ Namespace Pelvera.SharePoint.Remoting.WorkflowManagement
      System.Web.Services.WebServiceBindingAttribute(Name:="WorkflowSoap", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/workflow/")>  _
     Public Class Workflow
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
-        Implements App.SharePointSync.IAuthHeaderOptions
+        Implements Pelvera.SharePoint.Remoting.RequestManagement.IHttpWebRequestConfiguration
         
         ''' <summary>
         ''' Defaults to False, so until a caller sets it, requests carry the second header value.
@@ -82,7 +82,7 @@ Namespace Pelvera.SharePoint.Remoting.WorkflowManagement
         ''' Write-only. Set it before calling an operation, because GetWebRequest reads it as each
         ''' request is built.
         ''' </summary>
-        Public WriteOnly Property IncludeFormsAuthAcceptedHeader() As Boolean Implements App.SharePointSync.IAuthHeaderOptions.IncludeFormsAuthAcceptedHeader
+        Public WriteOnly Property IncludeFormsAuthAcceptedHeader() As Boolean Implements Pelvera.SharePoint.Remoting.RequestManagement.IHttpWebRequestConfiguration.IncludeFormsAuthAcceptedHeader
             Set(ByVal value As Boolean)
                 _includeFormsAuthAcceptedHeader = value
             End Set
@@ -431,6 +431,8 @@ Namespace Pelvera.SharePoint.Remoting.WorkflowManagement
     
 End Namespace
 
+' Repeat of Schema.RoleInfoDescriptor (Schema/ListSchema.vb), kept out of the build.
+#If False Then
 Namespace Pelvera.SharePoint.Remoting.Schema
     
     ''' <summary>
@@ -454,3 +456,4 @@ Namespace Pelvera.SharePoint.Remoting.Schema
     End Class
     
 End Namespace
+#End If

@@ -1,0 +1,14 @@
+using Pelvera.Windows.Application.Logging;
+
+namespace App.Core
+{
+    /// <summary>
+    /// Gives the application's error log writer (<see cref="ErrorLog.ActiveErrorLogWriter"/>).
+    /// </summary>
+    internal static class LoggerProvider
+    {
+        internal static IErrorLogWriter eWkNW() => ErrorLog.ActiveErrorLogWriter;
+
+        internal static IErrorLogWriter GetInstance() => ErrorLog.ActiveErrorLogWriter;
+    }
+}

@@ -1,0 +1,16 @@
+using Pelvera.Windows.Application.Logging;
+
+namespace __na20a411797ef57c2117596ae
+{
+	/// <summary>
+	/// The application's error log writer under the name that the list exporter, updater and evaluation
+	/// counter classes call; it is <see cref="Logging.LogManager.GetLogger"/>.
+	/// </summary>
+	public static class __n0f2a9dcd9667be9004505617
+	{
+		public static IErrorLogWriter eWkNW()
+		{
+			return Logging.LogManager.GetLogger();
+		}
+	}
+}

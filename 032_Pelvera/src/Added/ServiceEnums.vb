@@ -1,0 +1,266 @@
+' Enumerations of the SharePoint web service contracts that the SOAP proxies of this part use.
+
+Namespace Pelvera.SharePoint.Remoting.WebPartPagesManagement
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://microsoft.com/sharepoint/webpartpages")>
+    Public Enum Storage
+        None
+        Personal
+        [Shared]
+    End Enum
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://microsoft.com/sharepoint/webpartpages")>
+    Public Enum SPWebServiceBehavior
+        Version2
+        Version3
+    End Enum
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://microsoft.com/sharepoint/webpartpages")>
+    Public Enum FormatConversionOption
+        ConvertToWebPartDesignerPersistenceFormat
+        ConvertToWebPartPageDesignerFormat
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.SiteDataManagement
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://schemas.microsoft.com/sharepoint/soap/")>
+    Public Enum ObjectType
+        VirtualServer
+        ContentDatabase
+        SiteCollection
+        Site
+        Folder
+        List
+        ListItem
+        Item
+        ListItemAttachments
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.WebManagement
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://schemas.microsoft.com/sharepoint/soap/")>
+    Public Enum CustomizedPageStatus
+        None
+        Uncustomized
+        Customized
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.CopyManagement
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://schemas.microsoft.com/sharepoint/soap/")>
+    Public Enum FieldType
+        Invalid
+        [Integer]
+        Text
+        Note
+        DateTime
+        Counter
+        Choice
+        Lookup
+        [Boolean]
+        Number
+        Currency
+        URL
+        Computed
+        Threading
+        Guid
+        MultiChoice
+        GridChoice
+        Calculated
+        File
+        Attachments
+        User
+        Recurrence
+        CrossProjectLink
+        ModStat
+        AllDayEvent
+        [Error]
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.AreaManagement
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://microsoft.com/webservices/SharePointPortalServer/WebQueryService/")>
+    Public Enum AreaNavigation
+        [Default]
+        Show
+        Hide
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.TaxonomyManagement
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://schemas.microsoft.com/sharepoint/taxonomy/soap/")>
+    Public Enum StringMatchOption
+        StartsWith
+        ExactMatch
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.ROMDefinitionManagement
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://schemas.microsoft.com/sharepoint/soap/")>
+    Public Enum SecurableObjectType
+        Web
+        List
+        Folder
+        File
+        Item
+    End Enum
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://schemas.microsoft.com/sharepoint/soap/")>
+    Public Enum RoleInheritanceModifyType
+        BreakInheritance
+        ResetInheritance
+    End Enum
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://schemas.microsoft.com/sharepoint/soap/")>
+    Public Enum AclType
+        Inherited
+        Unique
+    End Enum
+
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://schemas.microsoft.com/sharepoint/soap/"), System.FlagsAttribute()>
+    Public Enum WebUpdateType
+        None = 0
+        UpdateTimeZone = 1
+        UpdateSortOrder = 2
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.Search
+
+    Public Enum SearchServiceType
+        FASTSearch = 0
+        EnterpriseSearch
+        StandardSearch
+        None
+    End Enum
+
+    Public Enum QueryType
+        Keyword
+        FullTextSql
+    End Enum
+
+    Public Enum SearchResultType
+        AllDocuments
+        WordDocuments
+        ExcelDocuments
+        PowerPointPresentation
+        Contacts
+        DataConnectionLibrary
+        DocumentLibrary
+        PictureLibrary
+        FormLibrary
+        Events
+        GenericList
+        Announcements
+        Links
+        Survey
+        DiscussionBoard
+        WikiPageLibrary
+        Issues
+        KPIList
+        Report
+        Tasks
+        ProjectTasks
+        AllResults
+        CustomList
+        DataConnectionFiles
+        DataSourceFiles
+        Discussions
+        DocumentSite
+        ExcelFiles
+        FileShares
+        ManageSites
+        Pictures
+        PowerPointFiles
+        SiteManagement
+        Surveys
+        WebPages
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting
+
+    <System.Flags()>
+    Public Enum PortalRight As Long
+        EmptyMask = 0
+        ViewArea = &H1L
+        ViewPages = &H2L
+        AddAndCustomizePages = &H4L
+        AddDelPrivateWebParts = &H8L
+        AddListItems = &H10L
+        ApplyStyleSheets = &H20L
+        BrowseDirectories = &H40L
+        CancelCheckout = &H80L
+        CreateCategory = &H100L
+        CreatePersonalSite = &H200L
+        CreateSSCSite = &H400L
+        DeleteListItems = &H800L
+        EditListItems = &H1000L
+        ManageAudiences = &H2000L
+        ManageCategory = &H4000L
+        ManageCategorySecurity = &H8000L
+        ManagePeople = &H10000L
+        ManagePersonalViews = &H20000L
+        ManageSearchIndexing = &H40000L
+        ManageSite = &H80000L
+        UpdatePersonalWebParts = &H100000L
+        UseSearch = &H200000L
+        FullMask = &H7FFFFFFFFFFFFFFFL
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.UI
+
+    Public Enum ScopeLevel
+        CurrentSiteAndSubSite = 0
+        AllContentInIndex
+    End Enum
+
+    Public Enum SearchEnumerationLevel
+        All = 0
+        ItemsOnly
+    End Enum
+
+    Public Enum PropertyComeFrom
+        SharePointSystemFields = 0
+        UserDefinedFields
+    End Enum
+
+    Public Enum FieldComeFrom
+        MetadataFile = 0
+        SharePointSystemFields = 1
+        UserDefinedFields = 2
+    End Enum
+
+    Public Enum SPFieldType
+        Text
+        DateTime
+        User
+    End Enum
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.WebManagement
+
+    ''' <summary>Kind of object an inventory result describes (InventoryRequestResult.ObjectType).</summary>
+    Public Enum InventoryRequestResultType
+        Web = 0
+        List = 1
+    End Enum
+
+End Namespace
