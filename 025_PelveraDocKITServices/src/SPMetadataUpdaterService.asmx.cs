@@ -14,6 +14,7 @@ using Microsoft.Office.Server.ApplicationRegistry.Runtime;
 using Microsoft.Office.Server.ApplicationRegistry.Infrastructure;
 using System.Web.Services.Protocols;
 using System.Text;
+using Pelvera.Dockit.Services14;
 
 namespace Pelvera.DocKIT.Services
 {

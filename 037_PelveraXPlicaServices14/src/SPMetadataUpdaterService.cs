@@ -27,13 +27,14 @@ using System.Web.Services;
 using System.Web.Services.Protocols;
 using System.Xml;
 using System.Xml.Serialization;
+using Pelvera.XPlica.Services15;
 using DatabaseBackedMetadataCatalog = Microsoft.SharePoint.BusinessData.MetadataModel.DatabaseBackedMetadataCatalog;
 
 namespace Pelvera.XPlica.Services14
 {
     [System.Web.Services.WebServiceBinding(ConformsTo = WsiProfiles.BasicProfile1_1)]
     [System.Web.Services.WebService(Namespace = "http://schemas.microsoft.com/sharepoint/soap/")]
-    public class SPMetadataUpdaterService : System.Web.Services.WebService
+    public partial class SPMetadataUpdaterService : System.Web.Services.WebService
     {
         public SPServiceHeader ServiceHeader;
         public SPMetadataUpdaterHeader UpdaterHeader;
@@ -408,7 +409,7 @@ namespace Pelvera.XPlica.Services14
                                         if (item.ModerationInformation != null)
                                         {
                                             item.ModerationInformation.Comment = details.Comment;
-                                            item.ModerationInformation.Status = details.ApprovalStatusType;
+                                            item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                             if (updateNeeded)
                                             {
                                                 item.SystemUpdate();
@@ -431,7 +432,7 @@ namespace Pelvera.XPlica.Services14
                                         if (item.ModerationInformation != null)
                                         {
                                             item.ModerationInformation.Comment = details.Comment;
-                                            item.ModerationInformation.Status = details.ApprovalStatusType;
+                                            item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                             item.Update();
                                         }
 
@@ -654,7 +655,7 @@ namespace Pelvera.XPlica.Services14
                                                     if (item.ModerationInformation != null)
                                                     {
                                                         item.ModerationInformation.Comment = details.Comment;
-                                                        item.ModerationInformation.Status = details.ApprovalStatusType;
+                                                        item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                                         item.SystemUpdate();
                                                     }
 
@@ -674,11 +675,11 @@ namespace Pelvera.XPlica.Services14
                                                     }
                                                     if (item.ModerationInformation != null)
                                                     {
-                                                        if (item.ModerationInformation.Status != details.ApprovalStatusType)
+                                                        if (item.ModerationInformation.Status != (SPModerationStatusType)details.ApprovalStatusType)
                                                         {
                                                             errorString += Constants.XPlicaSetSPContentApprovalStatusType;
                                                             item.ModerationInformation.Comment = details.Comment;
-                                                            item.ModerationInformation.Status = details.ApprovalStatusType;
+                                                            item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                                             item.Update();
                                                             errorString += Constants.XPlicaContentApprovalUpdated;
                                                         }
@@ -775,7 +776,7 @@ namespace Pelvera.XPlica.Services14
                                                             if (item.ModerationInformation != null)
                                                             {
                                                                 item.ModerationInformation.Comment = details.Comment;
-                                                                item.ModerationInformation.Status = details.ApprovalStatusType;
+                                                                item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                                                 item.SystemUpdate();
                                                             }
                                                             break;
@@ -791,10 +792,10 @@ namespace Pelvera.XPlica.Services14
                                                             item.UpdateOverwriteVersion();
                                                             if (item.ModerationInformation != null)
                                                             {
-                                                                if (item.ModerationInformation.Status != details.ApprovalStatusType)
+                                                                if (item.ModerationInformation.Status != (SPModerationStatusType)details.ApprovalStatusType)
                                                                 {
                                                                     item.ModerationInformation.Comment = details.Comment;
-                                                                    item.ModerationInformation.Status = details.ApprovalStatusType;
+                                                                    item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                                                     item.Update();
                                                                 }
                                                             }
@@ -815,7 +816,7 @@ namespace Pelvera.XPlica.Services14
                                                 if (item.ModerationInformation != null)
                                                 {
                                                     item.ModerationInformation.Comment = details.Comment;
-                                                    item.ModerationInformation.Status = details.ApprovalStatusType;
+                                                    item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                                     item.Update();
                                                 }
                                             }
@@ -1311,7 +1312,7 @@ namespace Pelvera.XPlica.Services14
                                         if (item.ModerationInformation != null)
                                         {
                                             item.ModerationInformation.Comment = details.Comment;
-                                            item.ModerationInformation.Status = details.ApprovalStatusType;
+                                            item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                             updateNeeded = true;
                                         }
 
@@ -1813,7 +1814,7 @@ namespace Pelvera.XPlica.Services14
                                 if (item.ModerationInformation != null)
                                 {
                                     item.ModerationInformation.Comment = details.Comment;
-                                    item.ModerationInformation.Status = details.ApprovalStatusType;
+                                    item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                     updateNeeded = true;
                                 }
                             }

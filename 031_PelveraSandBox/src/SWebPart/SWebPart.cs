@@ -411,7 +411,7 @@ namespace Pelvera.SandBox.SWebPart
                                     if (item.ModerationInformation != null)
                                     {
                                         item.ModerationInformation.Comment = details.Comment;
-                                        item.ModerationInformation.Status = details.ApprovalStatusType;
+                                        item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                         if (update)
                                             item.SystemUpdate();
                                         else
@@ -423,7 +423,7 @@ namespace Pelvera.SandBox.SWebPart
                                     if (item.ModerationInformation != null)
                                     {
                                         item.ModerationInformation.Comment = details.Comment;
-                                        item.ModerationInformation.Status = details.ApprovalStatusType;
+                                        item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                         item.Update();
                                     }
                                     update = false;
@@ -581,7 +581,7 @@ namespace Pelvera.SandBox.SWebPart
                                                 if (item.ModerationInformation != null)
                                                 {
                                                     item.ModerationInformation.Comment = details.Comment;
-                                                    item.ModerationInformation.Status = details.ApprovalStatusType;
+                                                    item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                                     item.SystemUpdate();
                                                 }
                                             } break;
@@ -612,10 +612,10 @@ namespace Pelvera.SandBox.SWebPart
                                                     item.UpdateOverwriteVersion();
                                                 if (item.ModerationInformation != null)
                                                 {
-                                                    if (item.ModerationInformation.Status != details.ApprovalStatusType)
+                                                    if (item.ModerationInformation.Status != (SPModerationStatusType)details.ApprovalStatusType)
                                                     {
                                                         item.ModerationInformation.Comment = details.Comment;
-                                                        item.ModerationInformation.Status = details.ApprovalStatusType;
+                                                        item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                                         item.Update();
                                                     }
 
@@ -673,7 +673,7 @@ namespace Pelvera.SandBox.SWebPart
                                             if (item.ModerationInformation != null)
                                             {
                                                 item.ModerationInformation.Comment = details.Comment;
-                                                item.ModerationInformation.Status = details.ApprovalStatusType;
+                                                item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                                 item.SystemUpdate();
                                             }
                                         } break;
@@ -683,10 +683,10 @@ namespace Pelvera.SandBox.SWebPart
                                                 item["Author"] = createdByUser;
                                             item["Editor"] = modifiedByUser;
                                             item.UpdateOverwriteVersion();
-                                            if (item.ModerationInformation != null && item.ModerationInformation.Status != details.ApprovalStatusType)
+                                            if (item.ModerationInformation != null && item.ModerationInformation.Status != (SPModerationStatusType)details.ApprovalStatusType)
                                             {
                                                 item.ModerationInformation.Comment = details.Comment;
-                                                item.ModerationInformation.Status = details.ApprovalStatusType;
+                                                item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                                 item.Update();
                                             }
                                             item["Editor"] = modifiedByUser;
@@ -702,7 +702,7 @@ namespace Pelvera.SandBox.SWebPart
                             else if (item.ModerationInformation != null)
                             {
                                 item.ModerationInformation.Comment = details.Comment;
-                                item.ModerationInformation.Status = details.ApprovalStatusType;
+                                item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                 item.Update();
                             }
                         }
@@ -935,7 +935,7 @@ namespace Pelvera.SandBox.SWebPart
                                 if (item.ModerationInformation != null)
                                 {
                                     item.ModerationInformation.Comment = details.Comment;
-                                    item.ModerationInformation.Status = details.ApprovalStatusType;
+                                    item.ModerationInformation.Status = (SPModerationStatusType)details.ApprovalStatusType;
                                     update = true;
                                 }
                             }

@@ -1,0 +1,1 @@
+<%@ WebService Language="C#" Class="Pelvera.DocKIT.Services.SPMetadataUpdaterService, Pelvera.DocKIT.Services" %>

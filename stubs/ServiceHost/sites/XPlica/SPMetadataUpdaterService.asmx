@@ -1,0 +1,1 @@
+<%@ WebService Language="C#" Class="Pelvera.XPlica.Services.SPMetadataUpdaterService, Pelvera.XPlica.Services" %>
