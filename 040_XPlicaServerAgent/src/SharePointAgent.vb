@@ -152,7 +152,7 @@ Public Class SharePointAgent
     Public Sub StopMigration(ByVal id As String) Implements ISharePointAgent.StopMigration
         Try
             If Not XPlicaSPServerAgent.host Is Nothing Then
-                XPlicaSPServerAgent.stopRunning(XPlicaSPServerAgent.host, id)
+                XPlicaSPServerAgent.stopRunning(XPlicaSPServerAgent.host, XPlicaSPServerAgent.host.BaseAddresses(0).Port.ToString())
             End If
         Catch ex As Exception
             StartUp.errorLogWriter.WriteToLog("SharePointAgent", "StopMigration", ex.Message)

@@ -4,7 +4,7 @@ Imports System.Threading
 Imports Pelvera.Office.Application.Logging
 
 Module StartUp
-    Public errorLogWriter As ProductErrorLogWriter
+    Public errorLogWriter As IErrorLogWriter
     Dim logPath As String = String.Empty
     Dim port As String = String.Empty
     ''' <summary>
@@ -39,15 +39,22 @@ Module StartUp
             End If
             ' The 12, 14 and 15 hives are probed in that order and the first one found wins; when
             ' none exists, spPath holds the last path tried, which goes into the log.
-            Dim spPath As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles), "Microsoft Shared\web server extensions\12\ISAPI\Microsoft.SharePoint.Dll")
+            ' The setting SharePointCommonFilesFolder (relative to the program's folder) can stand for Common Files.
+            Dim commonFilesFolder As String = Configuration.ConfigurationManager.AppSettings("SharePointCommonFilesFolder")
+            If String.IsNullOrEmpty(commonFilesFolder) Then
+                commonFilesFolder = Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles)
+            Else
+                commonFilesFolder = Path.Combine(Application.StartupPath, commonFilesFolder)
+            End If
+            Dim spPath As String = System.IO.Path.Combine(commonFilesFolder, "Microsoft Shared\web server extensions\12\ISAPI\Microsoft.SharePoint.Dll")
 
             'check if sharepoint 2007 file exists
             If IO.File.Exists(spPath) = False Then
                 'check if sharepoint 2010 file exists
-                spPath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles), "Microsoft Shared\web server extensions\14\ISAPI\Microsoft.SharePoint.Dll")
+                spPath = System.IO.Path.Combine(commonFilesFolder, "Microsoft Shared\web server extensions\14\ISAPI\Microsoft.SharePoint.Dll")
                 If IO.File.Exists(spPath) = False Then
                     'check if sharepoint 2013 file exists
-                    spPath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles), "microsoft shared\web server extensions\15\ISAPI\Microsoft.SharePoint.Dll")
+                    spPath = System.IO.Path.Combine(commonFilesFolder, "microsoft shared\web server extensions\15\ISAPI\Microsoft.SharePoint.Dll")
                     If IO.File.Exists(spPath) = False Then
 
                         errorLogWriter.WriteToLog("StartUp", "SubMain", "Unable to find SharePoint components. XPlica Server Agent requires SharePoint 2013/ SharePoint 2010/ SharePoint 2007 components. Please install SharePoint components to continue. XPlica Quick Migrator Agent will abort now. Path:" & spPath)
@@ -76,7 +83,7 @@ Module StartUp
             ' The mutex is requested with initial ownership; createdNew is False when another
             ' process already holds this name, so every instance must use exactly this name for
             ' the check to work.
-            Dim saMutex As Mutex = New Mutex(True, "XPlica Server Agent 2007", createdNew)
+            Dim saMutex As NamedMutex = New NamedMutex(True, "XPlica Server Agent 2007", createdNew)
             Try
                 If createdNew Then
                     Application.Run(New XPlicaSPServerAgent(port, appDataPath))
@@ -109,7 +116,10 @@ Module StartUp
             Dim myAppPath As String = String.Empty
             ' Major above 5 selects SHGetKnownFolderPath; older systems fall back to
             ' SHGetFolderPath with the folder id in Flags.
-            If Environment.OSVersion.Version.Major > 5 Then
+            If Environment.OSVersion.Platform <> PlatformID.Win32NT Then
+                ' shell32.dll is Windows only; elsewhere the runtime gives the common application data folder.
+                myAppPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "XPlica6x")
+            ElseIf Environment.OSVersion.Version.Major > 5 Then
                 SHGetKnownFolderPath(pathid, 0, IntPtr.Zero, processPath)
                 Dim applicationdirectory As String = Marshal.PtrToStringUni(processPath)
                 myAppPath = Path.Combine(applicationdirectory, "XPlica6x")
@@ -127,15 +137,15 @@ Module StartUp
 
             ' The writer must exist before the size check below, which reads its ErrorLogFile and
             ' ErrorLogPath.
-            errorLogWriter = MyApplication.InitializeProductErrorLogWriter(LogFileType.BulkMigratorErrorLog)
+            errorLogWriter = ErrorLog.CreateErrorLogWriter(LogFileType.Text)
             errorLogWriter.ProductName = "XPlicaServerAgent"
             errorLogWriter.ProductLongName = "XPlica Server Agent"
             errorLogWriter.ProductVersion = "6.9"
             errorLogWriter.ErrorLogPath = System.IO.Path.Combine(myAppPath, "XPlicaQuickMigratorAgent")
             initializeLogFileSuccess = True
-        Catch ex As ErrorLogFileException
+        Catch ex As FileOpenFailedException
             MessageBox.Show("XPlicaQuickMigratorAgent is unable to proceed." & vbCrLf & vbCrLf & "The following error occurred while opening error log file:" & vbCrLf & ex.Message & vbCrLf & vbCrLf & " Please run the application as an administrator", "XPlicaQuickMigratorAgent", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        Catch ex As LogFileHeaderInformationException
+        Catch ex As HeaderCheckingFailedException
             MessageBox.Show("XPlicaQuickMigratorAgent is unable to proceed." & vbCrLf & vbCrLf & "The following error occurred while retrieving log file header information:" & vbCrLf & ex.Message & vbCrLf & vbCrLf & " Please run the application as an administrator", "XPlicaQuickMigratorAgent", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
             MessageBox.Show("XPlicaQuickMigratorAgent is unable to proceed." & vbCrLf & vbCrLf & "The following error occurred while creating error log file:" & vbCrLf & ex.Message & vbCrLf & vbCrLf & " Please run the application as an administrator", "XPlicaQuickMigratorAgent", MessageBoxButtons.OK, MessageBoxIcon.Error)

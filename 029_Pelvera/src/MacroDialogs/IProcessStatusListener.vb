@@ -22,6 +22,11 @@ Namespace MacroDialogs
         ''' <param name="sender">The object which raises this event.</param>
         ''' <param name="e">The status information.</param>
         Delegate Sub OnUpdateStatusEventHandler(ByVal sender As Object, ByVal e As StatusUpdateEventArgs)
+
+        ''' <summary>
+        ''' Raised for each status update, with the text and the percentage completed.
+        ''' </summary>
+        Event ProcessStatusUpdate As OnUpdateStatusEventHandler
     End Interface
 
 End Namespace

@@ -38,6 +38,8 @@ Namespace App.Logging
         ''' </returns>
         Function WriteToLog(ByVal moduleName As String, ByVal functionName As String, ByVal ParamArray errorMessages() As Object) As Boolean
 
+        ReadOnly Property ProductName() As String
+
 
     End Interface
 

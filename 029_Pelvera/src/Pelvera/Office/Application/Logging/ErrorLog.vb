@@ -18,11 +18,11 @@ Namespace Pelvera.Office.Application.Logging
         End Property
 
         ''' <summary>
-        ''' Replaces the shared writer with a new ErrorLogWriter, leaving the previous one
+        ''' Replaces the shared writer with a new TextErrorLogWriter, leaving the previous one
         ''' undisposed, and returns that same instance.
         ''' </summary>
         Public Shared Function CreateErrorLogWriter(ByVal fileType As LogFileType) As IErrorLogWriter
-            Instance = New ErrorLogWriter
+            Instance = New TextErrorLogWriter
             Return Instance
         End Function
 
@@ -34,7 +34,7 @@ Namespace Pelvera.Office.Application.Logging
             Dim successful As Boolean = False
             If Not errorLogWriter Is Nothing Then
                 Try
-                    Dim writer As ErrorLogWriter = CType(errorLogWriter, ErrorLogWriter)
+                    Dim writer As TextErrorLogWriter = CType(errorLogWriter, TextErrorLogWriter)
                     writer.Dispose()
                     writer = Nothing
                     errorLogWriter = Nothing

@@ -477,6 +477,10 @@ namespace Pelvera.Office.Application.Logging
                 {
                     errorStreamWriter.WriteLine(string.Format("{0} {1}", "Platform:", operatingSystem.Platform.ToString()));
                     errorStreamWriter.WriteLine(string.Format("{0} {1}", "OS Version:", operatingSystem.Version.ToString()));
+                    // WMI is Windows only (Mono throws NotImplementedException): without it the two WMI
+                    // lines are left out and the rest of the header is still written.
+                    try
+                    {
                     var query = new SelectQuery("Win32_OperatingSystem");
                     if (query != null)
                     {
@@ -515,6 +519,10 @@ namespace Pelvera.Office.Application.Logging
                             search = null;
                         }
                         query = null;
+                    }
+                    }
+                    catch (NotImplementedException)
+                    {
                     }
                     LogHeader header = default;
                     if (_logHeaders != null)

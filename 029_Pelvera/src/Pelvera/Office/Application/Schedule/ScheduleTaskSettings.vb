@@ -616,7 +616,7 @@ Namespace Pelvera.Office.Application.Schedule
             End Set
         End Property
 
-        <System.Xml.Serialization.XmlAttribute()> Public Property ScheduleTaskDescription() As String Implements IScheduleTaskBase.ScheduleTaskDescription
+        <System.Xml.Serialization.XmlAttribute()> Public Property ScheduleTaskDescription() As String Implements IScheduleTaskBase.ScheduleTaskDescription, IScheduleAppliable.ScheduleTaskDescription
             Get
                 Return _scheduleTaskDescription
             End Get

@@ -1,0 +1,19 @@
+Namespace MacroDialogs
+    ''' <summary>
+    ''' Status source that StatusDialogHost hands to each ProgressDialog it shows: every update is raised as
+    ''' ProcessStatusUpdate to the dialog that listens to it.
+    ''' </summary>
+    Public Class ProcessStatusNotifier
+        Implements IProcessStatusListener
+
+        Public Event ProcessStatusUpdate As IProcessStatusListener.OnUpdateStatusEventHandler Implements IProcessStatusListener.ProcessStatusUpdate
+
+        Public Sub OnProcessStatusUpdate(ByVal statusText As String) Implements IProcessStatusListener.OnProcessStatusUpdate
+            RaiseEvent ProcessStatusUpdate(Me, New StatusUpdateEventArgs(statusText))
+        End Sub
+
+        Public Sub OnProcessStatusUpdate(ByVal statusText As String, ByVal percentageCompleted As Integer) Implements IProcessStatusListener.OnProcessStatusUpdate
+            RaiseEvent ProcessStatusUpdate(Me, New StatusUpdateEventArgs(statusText, percentageCompleted))
+        End Sub
+    End Class
+End Namespace
