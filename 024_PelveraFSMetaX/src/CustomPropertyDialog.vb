@@ -158,7 +158,7 @@ Public NotInheritable Class CustomPropertyDialog
     Private Sub RemoveAllButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveAllButton.Click
         Dim DeleteConfirmResult As DialogResult
         DeleteConfirmResult = MessageBox.Show(My.Resources.CUSTOMATTRIBUTEDEL, My.Resources.CUSTOMPROPMSG, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If DeleteConfirmResult = Windows.Forms.DialogResult.Yes Then
+        If DeleteConfirmResult = System.Windows.Forms.DialogResult.Yes Then
             CustomPropertyListbox.Items.Clear()
             RemoveButton.Enabled = False
             RemoveAllButton.Enabled = False

@@ -12,7 +12,7 @@ Partial Public Class MainForm
 
 #Region "Private variable declarations"
 
-    Private WithEvents processStatusUpdater As Pelvera.Windows.Application.UI.ProcessStatusUpdater
+    Private WithEvents processStatusUpdater As New Pelvera.Windows.Application.UI.ProcessStatusUpdater(True)
 
 #End Region
 

@@ -8,7 +8,6 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
 #Region "Private Variables"
-    Private Property processStatusUpdater As Pelvera.Windows.Application.UI.ProcessStatusUpdater
 #End Region
 
 #Region "Methods"
@@ -102,7 +101,6 @@ Partial Public Class MainForm
                     Try
                         Dim fileName As String = "ABCDEF"
                         Dim stream As FileSystem.FSFile
-                        MessageBox.Show(fileName)
 
                         stream = New FileSystem.FSFile()
                         stream.Open(CType(fileData(i1).FullName, String), True)

@@ -222,54 +222,54 @@ Partial Public Class MainForm
 	''' WithEvents lets Handles clauses attach to these boxes. Assigning a new CheckBox to a field
 	''' moves those handlers to the new instance.
 	''' </summary>
-	Private WithEvents docCheckBox As CheckBox
-	Private WithEvents xlsCheckBox As CheckBox
-	Private WithEvents pptCheckBox As CheckBox
-	Private WithEvents ppsCheckBox As CheckBox
-	Private WithEvents docxCheckBox As CheckBox
-	Private WithEvents xlsxCheckBox As CheckBox
-	Private WithEvents pptxCheckBox As CheckBox
-	Private WithEvents ppsxCheckBox As CheckBox
-	Private WithEvents aiCheckBox As CheckBox
-	Private WithEvents jpgCheckBox As CheckBox
-	Private WithEvents tifCheckBox As CheckBox
-	Private WithEvents bmpCheckBox As CheckBox
-	Private WithEvents pngCheckBox As CheckBox
-	Private WithEvents icoCheckBox As CheckBox
-	Private WithEvents dotCheckBox As CheckBox
-	Private WithEvents potCheckBox As CheckBox
-	Private WithEvents dotxCheckBox As CheckBox
-	Private WithEvents potxCheckBox As CheckBox
-	Private WithEvents docmCheckBox As CheckBox
-	Private WithEvents dotmCheckBox As CheckBox
-	Private WithEvents emfCheckBox As CheckBox
-	Private WithEvents wmfCheckBox As CheckBox
-	Private WithEvents msgCheckBox As CheckBox
-	Private WithEvents emlCheckBox As CheckBox
-	Private WithEvents gifCheckBox As CheckBox
-	Private WithEvents odtCheckBox As CheckBox
-	Private WithEvents odpCheckBox As CheckBox
-	Private WithEvents odsCheckBox As CheckBox
-	Private WithEvents vsdCheckBox As CheckBox
-	Private WithEvents fennodexCheckBox As CheckBox
-	Private WithEvents wmaCheckBox As CheckBox
-	Private WithEvents wmvCheckBox As CheckBox
-	Private WithEvents mp3CheckBox As CheckBox
-	Private WithEvents urlCheckBox As CheckBox
-	Private WithEvents zipCheckBox As CheckBox
-	Private WithEvents xpsCheckBox As CheckBox
-	Private WithEvents xlsmCheckBox As CheckBox
-	Private WithEvents xlsbCheckBox As CheckBox
-	Private WithEvents ottCheckBox As CheckBox
-	Private WithEvents odgCheckBox As CheckBox
-	Private WithEvents pdfCheckBox As CheckBox
-	Private WithEvents xltxCheckBox As CheckBox
-	Private WithEvents xltmCheckBox As CheckBox
-	Private WithEvents oftCheckBox As CheckBox
-	Private WithEvents mhtCheckBox As CheckBox
-	Private WithEvents psdCheckBox As CheckBox
-	Private WithEvents GeneralCheckBox As CheckBox
-	Private WithEvents vScrollBar1 As VScrollBar
+	Private WithEvents docCheckBox As New CheckBox()
+	Private WithEvents xlsCheckBox As New CheckBox()
+	Private WithEvents pptCheckBox As New CheckBox()
+	Private WithEvents ppsCheckBox As New CheckBox()
+	Private WithEvents docxCheckBox As New CheckBox()
+	Private WithEvents xlsxCheckBox As New CheckBox()
+	Private WithEvents pptxCheckBox As New CheckBox()
+	Private WithEvents ppsxCheckBox As New CheckBox()
+	Private WithEvents aiCheckBox As New CheckBox()
+	Private WithEvents jpgCheckBox As New CheckBox()
+	Private WithEvents tifCheckBox As New CheckBox()
+	Private WithEvents bmpCheckBox As New CheckBox()
+	Private WithEvents pngCheckBox As New CheckBox()
+	Private WithEvents icoCheckBox As New CheckBox()
+	Private WithEvents dotCheckBox As New CheckBox()
+	Private WithEvents potCheckBox As New CheckBox()
+	Private WithEvents dotxCheckBox As New CheckBox()
+	Private WithEvents potxCheckBox As New CheckBox()
+	Private WithEvents docmCheckBox As New CheckBox()
+	Private WithEvents dotmCheckBox As New CheckBox()
+	Private WithEvents emfCheckBox As New CheckBox()
+	Private WithEvents wmfCheckBox As New CheckBox()
+	Private WithEvents msgCheckBox As New CheckBox()
+	Private WithEvents emlCheckBox As New CheckBox()
+	Private WithEvents gifCheckBox As New CheckBox()
+	Private WithEvents odtCheckBox As New CheckBox()
+	Private WithEvents odpCheckBox As New CheckBox()
+	Private WithEvents odsCheckBox As New CheckBox()
+	Private WithEvents vsdCheckBox As New CheckBox()
+	Private WithEvents fennodexCheckBox As New CheckBox()
+	Private WithEvents wmaCheckBox As New CheckBox()
+	Private WithEvents wmvCheckBox As New CheckBox()
+	Private WithEvents mp3CheckBox As New CheckBox()
+	Private WithEvents urlCheckBox As New CheckBox()
+	Private WithEvents zipCheckBox As New CheckBox()
+	Private WithEvents xpsCheckBox As New CheckBox()
+	Private WithEvents xlsmCheckBox As New CheckBox()
+	Private WithEvents xlsbCheckBox As New CheckBox()
+	Private WithEvents ottCheckBox As New CheckBox()
+	Private WithEvents odgCheckBox As New CheckBox()
+	Private WithEvents pdfCheckBox As New CheckBox()
+	Private WithEvents xltxCheckBox As New CheckBox()
+	Private WithEvents xltmCheckBox As New CheckBox()
+	Private WithEvents oftCheckBox As New CheckBox()
+	Private WithEvents mhtCheckBox As New CheckBox()
+	Private WithEvents psdCheckBox As New CheckBox()
+	Private WithEvents GeneralCheckBox As New CheckBox()
+	Private WithEvents vScrollBar1 As New VScrollBar()
 #End Region
 
 End Class

@@ -1,12 +1,12 @@
 Imports System.IO
 
 Namespace FileSystem
-Friend Class FSWavSpecialPropertyReader
+Partial Friend Class FSWavSpecialPropertyReader
     ''' <summary>
     ''' Parses Windows Media content blocks with a BinaryReader, which always reads multi-byte
     ''' values little-endian.
     ''' </summary>
-    Public Class WMAVProperties
+    Partial Public Class WMAVProperties
         Implements IDisposable
         Public title As String
         Public artist As String

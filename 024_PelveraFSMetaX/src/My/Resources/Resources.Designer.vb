@@ -354,5 +354,263 @@ Namespace My.Resources
                 Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
+
+        Friend ReadOnly Property AppHeader() As String
+            Get
+                Return ResourceManager.GetString("AppHeader", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property AppName() As String
+            Get
+                Return ResourceManager.GetString("AppName", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOMATTRIBUTE() As String
+            Get
+                Return ResourceManager.GetString("CUSTOMATTRIBUTE", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOMATTRIBUTEDEL() As String
+            Get
+                Return ResourceManager.GetString("CUSTOMATTRIBUTEDEL", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOMPROPINVALID() As String
+            Get
+                Return ResourceManager.GetString("CUSTOMPROPINVALID", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOMPROPMSG() As String
+            Get
+                Return ResourceManager.GetString("CUSTOMPROPMSG", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOMPROPNULL() As String
+            Get
+                Return ResourceManager.GetString("CUSTOMPROPNULL", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property CustomProperty() As String
+            Get
+                Return ResourceManager.GetString("CustomProperty", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ErrorHeader() As String
+            Get
+                Return ResourceManager.GetString("ErrorHeader", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property SearchFileFolderErrorLog() As String
+            Get
+                Return ResourceManager.GetString("SearchFileFolderErrorLog", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _ObjectOpenDoubleBraces() As String
+            Get
+                Return ResourceManager.GetString("_ObjectOpenDoubleBraces", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _XML() As String
+            Get
+                Return ResourceManager.GetString("_XML", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _allFilesType() As String
+            Get
+                Return ResourceManager.GetString("_allFilesType", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _entering() As String
+            Get
+                Return ResourceManager.GetString("_entering", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _error() As String
+            Get
+                Return ResourceManager.GetString("_error", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorCheckingMetadataFile() As String
+            Get
+                Return ResourceManager.GetString("_errorCheckingMetadataFile", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorCreatingStreamMetadataFile() As String
+            Get
+                Return ResourceManager.GetString("_errorCreatingStreamMetadataFile", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorCreatingXMLFile() As String
+            Get
+                Return ResourceManager.GetString("_errorCreatingXMLFile", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorGettingFileExtension() As String
+            Get
+                Return ResourceManager.GetString("_errorGettingFileExtension", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorGettingPropertyItem() As String
+            Get
+                Return ResourceManager.GetString("_errorGettingPropertyItem", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorPrefix() As String
+            Get
+                Return ResourceManager.GetString("_errorPrefix", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorWhileProcessingFile() As String
+            Get
+                Return ResourceManager.GetString("_errorWhileProcessingFile", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorWritingDataRow() As String
+            Get
+                Return ResourceManager.GetString("_errorWritingDataRow", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorWritingDataTable() As String
+            Get
+                Return ResourceManager.GetString("_errorWritingDataTable", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _errorWritingHeaderRow() As String
+            Get
+                Return ResourceManager.GetString("_errorWritingHeaderRow", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _exiting() As String
+            Get
+                Return ResourceManager.GetString("_exiting", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _fileIterSubDir() As String
+            Get
+                Return ResourceManager.GetString("_fileIterSubDir", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _fstExtn() As String
+            Get
+                Return ResourceManager.GetString("_fstExtn", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _fstFieldPrefix() As String
+            Get
+                Return ResourceManager.GetString("_fstFieldPrefix", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _fstFieldSuffix() As String
+            Get
+                Return ResourceManager.GetString("_fstFieldSuffix", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _getFileExtension() As String
+            Get
+                Return ResourceManager.GetString("_getFileExtension", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _getPropertyItem() As String
+            Get
+                Return ResourceManager.GetString("_getPropertyItem", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _iName() As String
+            Get
+                Return ResourceManager.GetString("_iName", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _message() As String
+            Get
+                Return ResourceManager.GetString("_message", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _metadataFileCheck() As String
+            Get
+                Return ResourceManager.GetString("_metadataFileCheck", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _metadataFileCreationStarted() As String
+            Get
+                Return ResourceManager.GetString("_metadataFileCreationStarted", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _metadataFileIndexExceeded() As String
+            Get
+                Return ResourceManager.GetString("_metadataFileIndexExceeded", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _metadataStopped() As String
+            Get
+                Return ResourceManager.GetString("_metadataStopped", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _processingRootDirectory() As String
+            Get
+                Return ResourceManager.GetString("_processingRootDirectory", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _replyClosedDoubleQuotes() As String
+            Get
+                Return ResourceManager.GetString("_replyClosedDoubleQuotes", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _replyOpenDoubleQuotes() As String
+            Get
+                Return ResourceManager.GetString("_replyOpenDoubleQuotes", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property _streamMetadata() As String
+            Get
+                Return ResourceManager.GetString("_streamMetadata", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property dupliacteColumn() As String
+            Get
+                Return ResourceManager.GetString("dupliacteColumn", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace

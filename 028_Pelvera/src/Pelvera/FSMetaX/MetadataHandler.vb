@@ -89,7 +89,7 @@ Public Module MetadataHandler
             Return isValid
 
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.IsValidUserInputName(), Err.Number, StringTable.ErrorMessagePrefix() & ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.IsValidUserInputName(), Err.Number, StringTable.ErrorMessagePrefix() & ex.Message)
         End Try
     End Function
 #End Region
@@ -129,7 +129,7 @@ Public Module MetadataHandler
             Return isValid
 
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.IsValidCustomPropertyName(), Err.Number, StringTable.ErrorMessagePrefix() & ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.IsValidCustomPropertyName(), Err.Number, StringTable.ErrorMessagePrefix() & ex.Message)
         End Try
     End Function
 
@@ -160,13 +160,13 @@ Public Module MetadataHandler
         If Err.Number = 0 Then
             GetFileProperties(metadataFileName, metadataFileFormat, metadataSheetName, fileName)
         Else
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.WriteFileEntryName(), Err.Number, Err.Description)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.WriteFileEntryName(), Err.Number, Err.Description)
         End If
 
         Exit Sub
 
 Err_handler:
-        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.WriteFileEntryName(), Err.Number, Err.Description)
+        ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.WriteFileEntryName(), Err.Number, Err.Description)
 
     End Sub
 
@@ -274,7 +274,7 @@ Err_handler:
                                     _gstreamWriter.WriteLine(StringTable.QuoteText() + fileName + StringTable.ValueSeparator() + strFC + StringTable.ValueSeparator() + strFT + StringTable.ValueSeparator() + strFP + StringTable.ValueSeparator() + strFKW + StringTable.ValueSeparator() + strFS + StringTable.ValueSeparator() + strFA + StringTable.QuoteText())
                                 End If
                                 If Err.Number <> 0 Then
-                                    Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.WriteEntryError(), Err.Number, Err.Description)
+                                    ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.WriteEntryError(), Err.Number, Err.Description)
                                 End If
                             Else
 
@@ -309,18 +309,18 @@ Err_handler:
 
                             End If
                         Else
-                            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.ReadPropertiesError(), Err.Number, Err.Description)
+                            ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.ReadPropertiesError(), Err.Number, Err.Description)
                         End If
                     Else
-                        Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.OpenFileError(), Err.Number, Err.Description)
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.OpenFileError(), Err.Number, Err.Description)
                     End If
                 End If
             Else
-                Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.FileAccessError(), Err.Number, Err.Description)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.FileAccessError(), Err.Number, Err.Description)
             End If
             fileStream = Nothing
         Else
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.FileStreamError(), Err.Number, Err.Description)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.LogModuleName(), StringTable.GetFilePropertiesName(), StringTable.FileStreamError(), Err.Number, Err.Description)
         End If
 
         CallByName(splapp, StringTable.CleanupMethodName(), CallType.Method)
@@ -343,7 +343,7 @@ Err_handler:
             End If
 
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.HelperLogModuleName(), StringTable.QuotesMethodName(), ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.HelperLogModuleName(), StringTable.QuotesMethodName(), ex.Message)
         End Try
         Return StringFormat.Quotes(String.Empty)
     End Function
@@ -358,7 +358,7 @@ Err_handler:
             End If
 
         Catch ex As Exception
-            Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.HelperLogModuleName(), StringTable.DoubleQuotesMethodName(), ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(StringTable.HelperLogModuleName(), StringTable.DoubleQuotesMethodName(), ex.Message)
         End Try
         Return StringFormat.DoubleQuotes(String.Empty)
     End Function

@@ -148,7 +148,7 @@ Namespace Pelvera.FSMetaX
         Public Function InitializeProductErrorLogWriter() As Boolean
             Dim success As Boolean = False
             Dim writer As IErrorLogWriter = Nothing
-            Dim FileTypeName As LogFileType = LogFileType.DefaultErrorLogFileType
+            Dim FileTypeName As LogFileType = LogFileType.Text
             Try
                 writer = ErrorLog.CreateErrorLogWriter(FileTypeName)
                 ErrorLog.ActiveErrorLogWriter.ProductLongName = FSMetaX.Product.FullName & StringTable.ResourceText01() & FSMetaX.Product.ShortName & StringTable.ResourceText02()

@@ -234,7 +234,7 @@ Partial Friend Class FilePropertyReader
     ''' FilePropertyReader, so call this on the object they return. Strings never read are Nothing,
     ''' dates are the default Date, and counts are 0.
     ''' </summary>
-    Public Function SummaryEnum() As IDictionary(Of String, Object)
+    Public Function SummaryEnum() As IDictionary(Of String, Object) Implements FileSystem.IFSSummaryProperties.SummaryEnum
         Try
             Dim dic As IDictionary(Of String, Object) = New Dictionary(Of String, Object)
             ' Title, Subject, Author, Keywords and Comments are not in this dictionary and are
@@ -451,7 +451,7 @@ Partial Friend Class FilePropertyReader
     ''' This lists this instance's advanced fields. Values that were never read show as Nothing or
     ''' 0.
     ''' </summary>
-    Public Function AdvancedEnum() As IDictionary(Of String, Object)
+    Public Function AdvancedEnum() As IDictionary(Of String, Object) Implements FileSystem.IFSAdvancedProperties.AdvancedEnum
         Try
             Dim dic As IDictionary(Of String, Object) = New Dictionary(Of String, Object)
             dic.Add(StringTable.Η(), m_Category)
@@ -489,7 +489,7 @@ Partial Friend Class FilePropertyReader
     ''' This is Public and implements no interface member, so it is set and read only through the
     ''' class itself.
     ''' </summary>
-    Public Property PresentationFormat() As String
+    Public Property PresentationFormat() As String Implements FileSystem.IFSAdvancedProperties.PresentationFormat
         Get
             Return m_PresentationFormat
         End Get

@@ -103,7 +103,7 @@ Namespace Pelvera.SharePoint.Remoting
             End Get
         End Property
 
-        Public ReadOnly Property CollectLibrariesOnly As Boolean
+        Public ReadOnly Property CollectLibrariesOnly As Boolean Implements IListCollectQueryRequest.CollectLibrariesOnly
             Get
                 Return _collectLibrariesOnly
             End Get

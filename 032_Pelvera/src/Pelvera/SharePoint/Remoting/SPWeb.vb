@@ -23,42 +23,210 @@ Namespace Pelvera.SharePoint.Remoting
 
 #Region "Private"
 
-        Private m_Title As String = String.Empty
-        Private m_Url As String
-        Private m_InternalName As String
+        ' The other SPWeb files hold this value as _Title; both names reach the same field.
+
+        Private Property m_Title() As String
+
+            Get
+
+                Return _Title
+
+            End Get
+
+            Set(ByVal value As String)
+
+                _Title = value
+
+            End Set
+
+        End Property
+        ' The other SPWeb files hold this value as _Url; both names reach the same field.
+        Private Property m_Url() As String
+            Get
+                Return _Url
+            End Get
+            Set(ByVal value As String)
+                _Url = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _InternalName; both names reach the same field.
+        Private Property m_InternalName() As String
+            Get
+                Return _InternalName
+            End Get
+            Set(ByVal value As String)
+                _InternalName = value
+            End Set
+        End Property
         Private m_WebUrl As String
-        Private m_Description As String
-        Private m_Language As Integer
-        Private m_Version As SPVersion
-        Private m_ParentWeb As SPWeb = Nothing
-        Private m_RootWeb As SPWeb = Nothing
+        ' The other SPWeb files hold this value as _Description; both names reach the same field.
+        Private Property m_Description() As String
+            Get
+                Return _Description
+            End Get
+            Set(ByVal value As String)
+                _Description = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _Language; both names reach the same field.
+        Private Property m_Language() As Integer
+            Get
+                Return _Language
+            End Get
+            Set(ByVal value As Integer)
+                _Language = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _Version; both names reach the same field.
+        Private Property m_Version() As SPVersion
+            Get
+                Return _Version
+            End Get
+            Set(ByVal value As SPVersion)
+                _Version = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _parentWeb; both names reach the same field.
+        Private Property m_ParentWeb() As SPWeb
+            Get
+                Return _parentWeb
+            End Get
+            Set(ByVal value As SPWeb)
+                _parentWeb = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _rootweb; both names reach the same field.
+        Private Property m_RootWeb() As SPWeb
+            Get
+                Return _rootweb
+            End Get
+            Set(ByVal value As SPWeb)
+                _rootweb = value
+            End Set
+        End Property
         Private m_TopLevelWeb As SPWeb = Nothing
-        Private m_ClientContext As Microsoft.SharePoint.Client.ClientContext = Nothing
+        ' The other SPWeb files hold this value as _ClientContext; both names reach the same field.
+        Private Property m_ClientContext() As Microsoft.SharePoint.Client.ClientContext
+            Get
+                Return _ClientContext
+            End Get
+            Set(ByVal value As Microsoft.SharePoint.Client.ClientContext)
+                _ClientContext = value
+            End Set
+        End Property
         Private m_Configuration As Integer
-        Private m_WebTemplate As String
+        ' The other SPWeb files hold this value as _WebTemplate; both names reach the same field.
+        Private Property m_WebTemplate() As String
+            Get
+                Return _WebTemplate
+            End Get
+            Set(ByVal value As String)
+                _WebTemplate = value
+            End Set
+        End Property
 
         Private m_Flags As Int32
         Private m_Locale As UInt32 = 2070
         Private m_TimeZoneBias As Int32 = -330
-        Private m_CalendarType As Short = 1
+        ' The other SPWeb files hold this value as _calendarType; both names reach the same field.
+        Private Property m_CalendarType() As Short
+            Get
+                Return _calendarType
+            End Get
+            Set(ByVal value As Short)
+                _calendarType = value
+            End Set
+        End Property
         Private m_IsRootWeb As Boolean = False
         Private m_LastItemModifiedDate As DateTime = Nothing
 
         Private m_Webs As SPWebCollection = Nothing
         Private m_AllWebs As SPWebCollection = Nothing
-        Private m_Lists As SPListCollection = Nothing
+        ' The other SPWeb files hold this value as _lists; both names reach the same field.
+        Private Property m_Lists() As SPListCollection
+            Get
+                Return _lists
+            End Get
+            Set(ByVal value As SPListCollection)
+                _lists = value
+            End Set
+        End Property
 
         Private m_LocalCachingPath As String = String.Empty
 
-        Private m_Fields As SPFieldCollection
-        Private m_RoleDefinitions As SPRoleDefinitionCollection
-        Private m_SiteGroups As SPUserGroupCollection
-        Private m_SiteUsers As SharePointUserCollection
-        Private m_Groups As SPUserGroupCollection
-        Private m_Users As SharePointUserCollection
+        ' The other SPWeb files hold this value as _fields; both names reach the same field.
+
+        Private Property m_Fields() As SPFieldCollection
+
+            Get
+
+                Return _fields
+
+            End Get
+
+            Set(ByVal value As SPFieldCollection)
+
+                _fields = value
+
+            End Set
+
+        End Property
+        ' The other SPWeb files hold this value as _roleDefinitions; both names reach the same field.
+        Private Property m_RoleDefinitions() As SPRoleDefinitionCollection
+            Get
+                Return _roleDefinitions
+            End Get
+            Set(ByVal value As SPRoleDefinitionCollection)
+                _roleDefinitions = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _siteGroups; both names reach the same field.
+        Private Property m_SiteGroups() As SPUserGroupCollection
+            Get
+                Return _siteGroups
+            End Get
+            Set(ByVal value As SPUserGroupCollection)
+                _siteGroups = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _siteUsers; both names reach the same field.
+        Private Property m_SiteUsers() As SharePointUserCollection
+            Get
+                Return _siteUsers
+            End Get
+            Set(ByVal value As SharePointUserCollection)
+                _siteUsers = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _groups; both names reach the same field.
+        Private Property m_Groups() As SPUserGroupCollection
+            Get
+                Return _groups
+            End Get
+            Set(ByVal value As SPUserGroupCollection)
+                _groups = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _users; both names reach the same field.
+        Private Property m_Users() As SharePointUserCollection
+            Get
+                Return _users
+            End Get
+            Set(ByVal value As SharePointUserCollection)
+                _users = value
+            End Set
+        End Property
         Private m_UserNames As Dictionary(Of Integer, String)
         Private m_ContentTypes As SPContentTypeCollection = Nothing
-        Private m_FillInFieldAppendType As FillInFieldAppendType = FillInFieldAppendType.UseSharePointDefault
+        ' The other SPWeb files hold this value as _fillInFieldAppendType; both names reach the same field.
+        Private Property m_FillInFieldAppendType() As FillInFieldAppendType
+            Get
+                Return _fillInFieldAppendType
+            End Get
+            Set(ByVal value As FillInFieldAppendType)
+                _fillInFieldAppendType = value
+            End Set
+        End Property
 
         Private m_RenderArea As Area = Nothing
         Private m_CurrentViewId As Guid = Guid.Empty
@@ -80,19 +248,75 @@ Namespace Pelvera.SharePoint.Remoting
 
         Private m_IsPublishingWeb As Boolean = False
 
-        Private m_RequestManager As HttpRequestManager
+        ' The other SPWeb files hold this value as _requestManager; both names reach the same field.
+
+        Private Property m_RequestManager() As HttpRequestManager
+
+            Get
+
+                Return _requestManager
+
+            End Get
+
+            Set(ByVal value As HttpRequestManager)
+
+                _requestManager = value
+
+            End Set
+
+        End Property
         Private m_DefinitionManager As SPDefinitionManager
 
         Private m_SiteUserGroup As Schema.SiteUserGroup.UserGroupDataTable
-        Private m_SiteUserInformation As Schema.SiteUsersInformation.SiteUserInformationDataTable
+        ' The other SPWeb files hold this value as _SiteUserInformation; both names reach the same field.
+        Private Property m_SiteUserInformation() As Schema.SiteUsersInformation.SiteUserInformationDataTable
+            Get
+                Return _SiteUserInformation
+            End Get
+            Set(ByVal value As Schema.SiteUsersInformation.SiteUserInformationDataTable)
+                _SiteUserInformation = value
+            End Set
+        End Property
 
-        Private m_SearchService As SearchService = Nothing
+        ' The other SPWeb files hold this value as _SearchService; both names reach the same field.
+
+        Private Property m_SearchService() As SearchService
+
+            Get
+
+                Return _SearchService
+
+            End Get
+
+            Set(ByVal value As SearchService)
+
+                _SearchService = value
+
+            End Set
+
+        End Property
 
         Private m_MasterUrl As String
         Private m_QuickLaunchEnabled As Boolean = False
         Private m_TreeViewEnabled As Boolean = False
-        Private m_QuickLaunchNodes As List(Of NavigationNodes) = New List(Of NavigationNodes)
-        Private m_TopNavigationNodes As List(Of NavigationNodes) = New List(Of NavigationNodes)
+        ' The other SPWeb files hold this value as _QuickLaunchNodes; both names reach the same field.
+        Private Property m_QuickLaunchNodes() As List(Of NavigationNodes)
+            Get
+                Return _QuickLaunchNodes
+            End Get
+            Set(ByVal value As List(Of NavigationNodes))
+                _QuickLaunchNodes = value
+            End Set
+        End Property
+        ' The other SPWeb files hold this value as _TopNavigationNodes; both names reach the same field.
+        Private Property m_TopNavigationNodes() As List(Of NavigationNodes)
+            Get
+                Return _TopNavigationNodes
+            End Get
+            Set(ByVal value As List(Of NavigationNodes))
+                _TopNavigationNodes = value
+            End Set
+        End Property
         Private m_InheritTopNavigation As Boolean = False
 
         Private m_CustomMasterUrl As String
@@ -147,6 +371,7 @@ Namespace Pelvera.SharePoint.Remoting
                 site = site.TrimEnd("/"c)
             End If
             Me.m_WebUrl = site
+            Me.m_Url = site
 
             Me.m_ClientContext = Me.RequestManager.CreateClientContext(Me.Url)
 

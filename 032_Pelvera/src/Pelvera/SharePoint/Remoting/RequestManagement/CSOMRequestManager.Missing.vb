@@ -38,9 +38,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Dim query As New CamlQuery()
                 query.FolderServerRelativeUrl = folderUrl
                 Dim viewXml As New StringBuilder(If(recursive, "<View Scope=""RecursiveAll"">", "<View>"))
+                ' Only the query narrows the items: the client object model hands every field value of
+                ' each item back, so the view fields need not be named.
                 If request.ViewQuery IsNot Nothing Then
                     viewXml.Append("<Query>").Append(request.ViewQuery.Query).Append("</Query>")
-                    If Not String.IsNullOrEmpty(request.ViewQuery.ViewFields) Then viewXml.Append("<ViewFields>").Append(request.ViewQuery.ViewFields).Append("</ViewFields>")
                 End If
                 viewXml.Append("</View>")
                 query.ViewXml = viewXml.ToString()

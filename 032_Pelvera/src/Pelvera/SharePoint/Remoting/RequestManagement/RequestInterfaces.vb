@@ -46,10 +46,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Sub OnInventoryCollectRequest(ByVal result As RequestResult)
     End Interface
 
+    ''' <summary>A list request narrowed by an XPath query over the list collection.</summary>
     Public Interface IListCollectQueryRequest
-        Inherits ICollectRequest
+        Inherits IListCollectRequest
         ReadOnly Property Query() As String
-        Sub OnInventoryCollectRequest(ByVal result As RequestResult)
     End Interface
 
     Public Interface ICollectInventoryRequest

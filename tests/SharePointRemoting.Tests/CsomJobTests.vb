@@ -1,0 +1,68 @@
+Imports System.IO
+Imports Pelvera.SharePoint.Remoting
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Job 3 of the remote object model on a SharePoint 2010 site (CSOM path): connect and read lists
+''' and items, upload a file to a library and read it back, update an item's field and read the
+''' value back.
+''' </summary>
+Public Class CsomJobTests
+    Implements IClassFixture(Of CsomSite)
+
+    Private ReadOnly _site As CsomSite
+
+    Public Sub New(ByVal site As CsomSite)
+        _site = site
+    End Sub
+
+    <Fact>
+    Public Sub Connect_ReadsTheSiteItsListsAndTheirItems()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+
+        Assert.Equal("Test Site", web.Title)
+        Dim titles As List(Of String) = web.Lists.Cast(Of SPList)().Select(Function(l) l.Title).ToList()
+        Assert.Contains(CsomSite.LibraryTitle, titles)
+        Assert.Contains(CsomSite.ListTitle, titles)
+        Dim files As List(Of String) = web.Lists(CsomSite.LibraryTitle).Root.Files.Cast(Of SPFile)().Select(Function(f) f.Name).ToList()
+        Assert.Contains("readme.txt", files)
+        Dim tasks As SPList = web.Lists(CsomSite.ListTitle)
+        Dim entries As List(Of SPFile) = tasks.Root.Files.Cast(Of SPFile)().ToList()
+        Assert.Contains(entries, Function(e) CStr(e("Title")) = "Prepare budget")
+    End Sub
+
+    <Fact>
+    Public Sub UploadedFile_IsReadBack()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim library As SPList = web.Lists(CsomSite.LibraryTitle)
+        Dim url As String = library.ServerRelativeUrl.TrimEnd("/"c) & "/report.txt"
+        Dim content As Byte() = Text.Encoding.UTF8.GetBytes("quarterly figures")
+
+        Dim target As SPFile = library.GetFile(url)
+        Assert.True(target.SaveBinary(New MemoryStream(content), "first upload"))
+
+        Dim again As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim stored As SPFile = again.Lists(CsomSite.LibraryTitle).Root.Files.Cast(Of SPFile)().Single(Function(f) f.Name = "report.txt")
+        Using reader As New StreamReader(stored.OpenBinary())
+            Assert.Equal("quarterly figures", reader.ReadToEnd())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UpdatedField_IsReadBack()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim tasks As SPList = web.Lists(CsomSite.ListTitle)
+        Dim entry As SPFile = tasks.Root.Files.Cast(Of SPFile)().Single(Function(e) CStr(e("Title")) = "Review contract")
+        Dim itemId As Integer = CInt(entry("ID"))
+        Dim item As SPListItem = tasks.GetFastItem(entry.Name, entry.Url, itemId)
+        item.SetMetadataValue("Title", "Approve budget")
+        Assert.True(item.UpdateMetadata())
+
+        Dim again As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim stored As SPFile = again.Lists(CsomSite.ListTitle).Root.Files.Cast(Of SPFile)().Single(Function(f) CInt(f("ID")) = itemId)
+        Assert.Equal("Approve budget", CStr(stored("Title")))
+    End Sub
+
+End Class
