@@ -6,6 +6,8 @@ namespace Pelvera.XPlica.Exporting.Model
     using System.IO;
     using Pelvera.Windows.Application.Data;
     using Pelvera.Windows.Application.Logging;
+    using Pelvera.XPlica.Exporting.Properties;
+    using TextReader = Pelvera.Windows.Application.Data.TextReader;
 
     /// <summary>
     /// Provides methods to read data from data-files.
@@ -373,7 +375,7 @@ namespace Pelvera.XPlica.Exporting.Model
                     {
                         // The first page of a spreadsheet comes from the reader the pageable file
                         // already holds, not from the static OpenXmlManager.
-                        pageableFile.ContentTable = pageableFile.OpenXMLReader.GetExtractedMetadataTable(1);
+                        pageableFile.ContentTable = OpenXmlManager.GetExtractedMetadataTable(pageableFile.FileName, pageableFile.SheetName, 1, int.MaxValue, ref errorMessage);
                     }
                     catch (Exception ex)
                     {
@@ -402,7 +404,7 @@ namespace Pelvera.XPlica.Exporting.Model
             if (pageableFile.FileName.EndsWith(Resources.ExtensionHashXLSX, StringComparison.InvariantCultureIgnoreCase))
             {
                 pageableFile.ContentTable.Rows.Clear();
-                    pageableFile.ContentTable = pageableFile.OpenXMLReader.GetExtractedMetadataTable(startIndex + 1);
+                    pageableFile.ContentTable = OpenXmlManager.GetExtractedMetadataTable(pageableFile.FileName, pageableFile.SheetName, startIndex + 1, int.MaxValue, ref errorMessage);
             }
             else
             {

@@ -11,7 +11,8 @@ namespace Pelvera.XPlica.Exporting.Model
         DoNotMigrate,
         FromExternalReferenceFile,
         FromSource,
-        Specified
+        Specified,
+        CheckInCommentsForNewVersions
     }
 
     /// <summary>

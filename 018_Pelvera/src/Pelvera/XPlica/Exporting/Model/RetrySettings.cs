@@ -20,6 +20,7 @@ namespace Pelvera.XPlica.Exporting.Model
         {
             Yes = 0,
             No = 1,
+            CurrentJob = Yes,
         }
     }
 }

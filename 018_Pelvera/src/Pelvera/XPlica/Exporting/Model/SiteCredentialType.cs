@@ -6,6 +6,7 @@ namespace Pelvera.XPlica.Exporting.Model
         UseStoredProfile,
         UseCredential,
         UseInherited,
-        UseFederated
+        UseFederated,
+        BlankCredential
     }
 }

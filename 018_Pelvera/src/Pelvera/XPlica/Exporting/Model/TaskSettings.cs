@@ -13,7 +13,7 @@ namespace Pelvera.XPlica.Exporting.Model
 {
     [Serializable]
     [XmlType("TaskSettings", Namespace = "http://schemas.pelvera.example/xplica2010/tasksettings/")]
-    public class TaskSettings : TaskBase
+    public partial class TaskSettings : TaskBase
     {        
         private bool _paginate = false;
         private RuleSettings _ruleSettings = null;                       

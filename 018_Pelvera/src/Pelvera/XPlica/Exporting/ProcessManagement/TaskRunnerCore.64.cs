@@ -19,7 +19,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 	/// <summary>
 	/// A TaskRunnerCore class is to export a list/library from one location to another.
 	/// </summary>
-	public class TaskRunnerCore : Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerBase, ITaskRunner
+	public partial class TaskRunnerCore : Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerBase, ITaskRunner
 	{
 		#region [ Public Property ]
 		

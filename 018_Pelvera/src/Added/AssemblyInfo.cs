@@ -1,0 +1,4 @@
+// Assembly attributes of the migrator engine: its tests reach the engine's internal string tables.
+using System.Runtime.CompilerServices;
+
+[assembly: InternalsVisibleTo("Migrator.Tests")]

@@ -1,0 +1,159 @@
+using System;
+using System.Data;
+using System.IO;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+using Pelvera.Windows.Application.Logging;
+using Pelvera.Windows.Application.Usage;
+using Pelvera.XPlica.Exporting;
+using Pelvera.XPlica.Exporting.Model;
+using Pelvera.XPlica.Exporting.ProcessManagement;
+using Pelvera.XPlica.Exporting.Schema;
+using Pelvera.XPlica.Exporting.XPlicaListManagement15;
+using Xunit;
+
+namespace Migrator.Tests
+{
+    public class MigratorJobTests : IDisposable
+    {
+        private readonly string folder = Path.Combine(Path.GetTempPath(), "migrator-tests-" + Guid.NewGuid().ToString("N"));
+
+        public MigratorJobTests()
+        {
+            Directory.CreateDirectory(folder);
+            // The program opens its error log before any task runs; the engine's classes log through it.
+            IErrorLogWriter writer = ErrorLog.CreateErrorLogWriter(LogFileType.Text);
+            writer.ProductName = "Migrator";
+            writer.ProductLongName = "Migrator Tests";
+            writer.ProductVersion = "1.0";
+            writer.ErrorLogPath = folder;
+        }
+
+        public void Dispose()
+        {
+            ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter);
+            Directory.Delete(folder, true);
+        }
+
+        // Job 5: a batch run reads one source/destination pair a row from its batch file.
+        [Fact]
+        public void BatchFileGivesOneSourceDestinationPairPerRow()
+        {
+            string batchFile = Path.Combine(folder, "batch.csv");
+            File.WriteAllText(batchFile,
+                ExportTable.SourcePath + "," + ExportTable.DestinationPath + "\r\n" +
+                "http://127.0.0.1:8080/sites/a/Docs,http://127.0.0.1:8080/sites/b/Docs\r\n" +
+                "http://127.0.0.1:8080/sites/a/Tasks,http://127.0.0.1:8080/sites/b/Tasks\r\n");
+            // TaskSettings.ExportItems builds the items file this way for a batch task; TaskSettings itself can't be built
+            // here yet (its base class's schedule settings need a scheduler member that the scheduler stand-in lacks).
+            ExportItemsDataFile items = new ExportItemsDataFile(br.td(), null, false);
+            items.FileName = batchFile;
+            Assert.True(items.Read());
+
+            Assert.Equal(2, items.ContentTable.Rows.Count);
+            Assert.Equal("http://127.0.0.1:8080/sites/b/Tasks", items.ContentTable.Rows[1][ExportTable.DestinationPath]);
+        }
+
+        // The evaluation gate of the run loops: an evaluation edition whose export allowance can't be read has none left.
+        [Fact]
+        public void EvaluationEditionWithoutAllowanceIsOutsideTheLimit()
+        {
+            EvalTypeEnum edition = Product.EvalType;
+            try
+            {
+                Product.EvalType = EvalTypeEnum.Eval;
+                Assert.False(LicenseChecker.IsWithinLicenseLimit());
+                Assert.False(LicenseManager.IsWithinEvaluationLimit());
+            }
+            finally
+            {
+                Product.EvalType = edition;
+            }
+        }
+
+        // Job 7: the result sets of a run, read back the way 039's activity viewer reads them.
+        [Fact]
+        public void ActivityViewerReadsTheRunsResultSets()
+        {
+            ExportProcessResult written = new ExportProcessResult();
+            written.TaskProcessDetails.AddTaskProcessDetailsRow(DateTime.Now, "done", 12, 1, "Docs", "Completed");
+            written.ListProcessStatistics.AddListProcessStatisticsRow(DateTime.Now.ToString(), "http://src/Docs", "http://dst/Docs", "Docs",
+                1, 12, 1, 11, 2, 9, 0, 1, 0, 0, 0, 3, 0, 11, 1, "Completed", "", 1);
+            LibrarySettings librarySettings = new LibrarySettings();
+            LibrarySettings.ExportLibraryPairRow pair = librarySettings.ExportLibraryPair.AddExportLibraryPairRow("http://src/Docs", "http://dst/Docs", "");
+            LibrarySettings.LibraryRow library = librarySettings.Library.AddLibraryRow("http://dst/Docs", "Docs", "101", "1", "101", "");
+            librarySettings.ContentType.AddContentTypeRow(library, "Document", true);
+            librarySettings.AssociatedField.AddAssociatedFieldRow(pair, "Title", "Text", "Title", "Text", true, false, 0);
+            string resultsFile = Path.Combine(folder, "results.xml");
+            string settingsFile = Path.Combine(folder, "settings.xml");
+            written.WriteXml(resultsFile);
+            librarySettings.WriteXml(settingsFile);
+
+            TaskRunnerCore taskCore = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+            taskCore.ListItemProcessCountSet.ReadXml(resultsFile);
+            taskCore.LibrarySettingsSet.ReadXml(settingsFile);
+
+            ExportProcessResult.TaskProcessDetailsRow details = taskCore.ListItemProcessCountSet.TaskProcessDetails[0];
+            Assert.Equal(1, details.TotalTaskErrorCount);
+            Assert.True(details.IsDoesMetadataFileExistNull());
+            Assert.Equal(9, taskCore.ListItemProcessCountSet.ListProcessStatistics[0].ExportedFileCount);
+            LibrarySettings.ExportLibraryPairRow readPair = taskCore.LibrarySettingsSet.ExportLibraryPair[0];
+            LibrarySettings.LibraryRow destination = (LibrarySettings.LibraryRow)taskCore.LibrarySettingsSet.Library.Rows.Find(readPair.DestinationName);
+            Assert.NotNull(destination);
+            Assert.Single(taskCore.LibrarySettingsSet.ContentType.Select("Library_ID = '" + destination.Name + "'"));
+            Assert.Single(taskCore.LibrarySettingsSet.AssociatedField.Select("ExportIndex = '" + readPair.ExportIndex + "'"));
+        }
+
+        // Part of job 7: the run's activity logs are created under the task's activity folder when the run starts.
+        [Fact]
+        public void StartingTheActivityLogsCreatesTheLogFolderAndLogs()
+        {
+            TaskRunnerCore taskCore = new TaskRunnerCore("", "", false, false, false, null, null, false,
+                SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+            string activityFolder = folder + Path.DirectorySeparatorChar;
+
+            Assert.True(taskCore.CreateTaskActivityPersistance(activityFolder));
+            Assert.True(taskCore.CloseTaskActivityPersistance());
+
+            string logFolder = activityFolder + ResourceStrings.azw();
+            Assert.True(Directory.Exists(logFolder));
+            Assert.StartsWith("\"" + ResourceStrings.azz() + "\"", File.ReadAllLines(logFolder + ResourceStrings.azy())[0]);
+            Assert.True(File.Exists(logFolder + ResourceStrings.bal()));
+        }
+
+        // Job 4: the CSV lookup file gives the metadata of each file-system path that is imported.
+        [Fact]
+        public void MetadataLookupFileGivesTheMetadataOfEachPath()
+        {
+            string lookupFile = Path.Combine(folder, "metadata.csv");
+            File.WriteAllText(lookupFile,
+                CommonStrings.m_sPathToMetadataColumnHeader + ",Title,Department\r\n" +
+                "C:\\Share\\a.docx,Plan A,R&amp;D\r\n" +
+                "C:\\Share\\b.docx,Plan B,Sales\r\n");
+            long recordCount;
+            LookupDataFile checkedFile = new LookupDataFile();
+            Assert.True(checkedFile.IsValidMetadataTable(lookupFile, string.Empty, out recordCount));
+            Assert.Equal(2, recordCount);
+            Assert.False(checkedFile.DoesMetadataContainForDocumentVersions);
+
+            LookupDataFile lookup = new LookupDataFile();
+            lookup.FileName = lookupFile;
+            Assert.True(lookup.Read());
+
+            Assert.Equal(2, lookup.ContentTable.Rows.Count);
+            Assert.Equal("Plan B", lookup.ContentTable.Rows[1]["Title"]);
+        }
+
+        // The lookup file must name the path of each file; without that column it is refused.
+        [Fact]
+        public void MetadataLookupFileWithoutPathColumnIsRefused()
+        {
+            string lookupFile = Path.Combine(folder, "metadata.csv");
+            File.WriteAllText(lookupFile, "Title,Department\r\nPlan A,Sales\r\n");
+            LookupDataFile lookup = new LookupDataFile();
+
+            Exception refused = Assert.ThrowsAny<Exception>(() => lookup.IsValidMetadataTable(lookupFile, string.Empty));
+            Assert.Equal(CommonStrings.m_sMissingColumnExceptionMessage, refused.Message);
+            Assert.Null(lookup.ContentTable);
+        }
+    }
+}
