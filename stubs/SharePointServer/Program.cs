@@ -8,7 +8,9 @@
 //
 // Start:  mono SharePointServer.exe --port 8181 [--root DIR] [--version 12.0.0.6421]
 //         (port also from SP_STANDIN_PORT; version is the one reported in the
-//          MicrosoftSharePointTeamServices header and /_vti_pvt/buildversion.cnf)
+//          MicrosoftSharePointTeamServices header and /_vti_pvt/buildversion.cnf: the program's request
+//          manager sends every call through SOAP/RPC for 6.x, through SOAP/RPC and CSOM for 12.x, and
+//          mostly through CSOM for 14.x and later)
 using System;
 using System.Threading;
 

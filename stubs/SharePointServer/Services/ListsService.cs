@@ -323,10 +323,13 @@ namespace SharePointServer
             foreach (var values in states)
             {
                 sb.Append("<Version");
-                string value = field == "_UIVersionString" ? (string)values["_UIVersionString"] ?? "1.0" : StoreAccess.RowValue(values[field], type) ?? "";
+                string modified = Soap.IsoDate(StoreAccess.Date(values["Modified"], DateTime.UtcNow));
+                string editor = EditorText(site, values["Editor"]);
+                string value = field == "_UIVersionString" ? (string)values["_UIVersionString"] ?? "1.0"
+                    : field == "Modified" ? modified : field == "Editor" ? editor : StoreAccess.RowValue(values[field], type) ?? "";
                 sb.Append(Soap.Attr(field, value));
-                sb.Append(Soap.Attr("Modified", Soap.IsoDate(StoreAccess.Date(values["Modified"], DateTime.UtcNow))));
-                sb.Append(Soap.Attr("Editor", EditorText(site, values["Editor"])));
+                if (field != "Modified") sb.Append(Soap.Attr("Modified", modified));
+                if (field != "Editor") sb.Append(Soap.Attr("Editor", editor));
                 sb.Append(" />");
             }
             return sb.Append("</Versions>").ToString();
