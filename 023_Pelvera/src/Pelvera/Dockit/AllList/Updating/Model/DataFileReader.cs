@@ -7,6 +7,7 @@ using System.Data.OleDb;
 using System.Xml.Xsl;
 using System.Xml.Serialization;
 using Pelvera.Windows.Application.Data;
+using Pelvera.DocKIT;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Common.AllListSettings;
 using Pelvera.Common.PicklistBuilder;

@@ -4,7 +4,7 @@ using System.Xml.Serialization;
 using Pelvera.Common.SystemHelper;
 using Pelvera.DocKIT.AllList.Updating.Common;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using Pelvera.Windows.Application.Logging;
 using System.Data.OleDb;
 using System.Data;
 using System.Collections.Generic;

@@ -192,5 +192,8 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
 
         [XmlAttribute]
         public bool AllowSP2010ListItemLastVersionSuppressUpdate;
+
+        [XmlArray("ColumMappings"), XmlArrayItem("ColumnMapping")]
+        public List<ColumnMapping> columnMapping = new List<ColumnMapping>();
     }
 }

@@ -5,12 +5,14 @@ using System.Linq;
 using System.Xml.Serialization;
 using Pelvera.Windows.Application.Exception;
 using Pelvera.Windows.Application.Logging;
+using Pelvera.Windows.Application.Data;
+using Pelvera.Dockit.AllList.Updating.Model;
 
-namespace Pelvera.Dockit.AllList.Updating.Model
+namespace Pelvera.DocKIT.AllList.Updating.Model
 {
     [Serializable]
     [XmlType("TaskSettings", Namespace = "http://schemas.pelvera.com/Dockit2010/tasksettings/")]
-    public class TaskSettings : TaskBase
+    public partial class TaskSettings : TaskBase
     {
         
         [XmlAttribute]
@@ -901,12 +903,12 @@ namespace Pelvera.Dockit.AllList.Updating.Model
                 if (!string.IsNullOrEmpty(MetadataSettings.FileContentType) && string.IsNullOrEmpty(Metadata.FileContentType))
                 {
                     Metadata.FileContentType = MetadataSettings.FileContentType;
-                    Metadata.FileContentTypeOption = MetadataSettings.FileContentTypeOption;
+                    Metadata.FileContentTypeOption = (Pelvera.DocKIT.Controls.ContentTypeOptions)MetadataSettings.FileContentTypeOption;
                 }
                 if (!string.IsNullOrEmpty(MetadataSettings.FolderContentType) && string.IsNullOrEmpty(Metadata.FolderContentType))
                 {
                     Metadata.FolderContentType = MetadataSettings.FolderContentType;
-                    Metadata.FolderContentTypeOption = MetadataSettings.FolderContentTypeOption;
+                    Metadata.FolderContentTypeOption = (Pelvera.DocKIT.Controls.ContentTypeOptions)MetadataSettings.FolderContentTypeOption;
                 }
 
                 foreach (Pelvera.DMS.Controls.MappingColumns column in Templatemapping.ColumnMapping.Columns)

@@ -1,0 +1,159 @@
+// The program's own remote object model (hashed namespace, declared nowhere in the first commit):
+// written from its callers (023's ListExecutionContext, 018's ListDetailsCache) on top of 032's
+// SharePoint object model. A remote list hands out its fields; a remote field exposes its names,
+// type, choices and lookup relation.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using Pelvera.SharePoint.Remoting;
+
+namespace __n9571a7e38acef1757c493517
+{
+    /// <summary>A SharePoint list as the engines see it.</summary>
+    public class __n91f896a55e0fb7e0201555a4 : IDisposable
+    {
+        private SPList _list;
+        private RemoteFieldCollection _fields;
+
+        public __n91f896a55e0fb7e0201555a4(SPList list)
+        {
+            _list = list;
+        }
+
+        /// <summary>The 032 list behind this one.</summary>
+        public SPList List
+        {
+            get { return _list; }
+        }
+
+        /// <summary>The list's fields, read once from the server.</summary>
+        public RemoteFieldCollection __nec6e1c77fb34b500939e1aa0()
+        {
+            if (_fields == null && _list != null && _list.Fields != null)
+            {
+                _fields = new RemoteFieldCollection(_list.Fields);
+            }
+            return _fields;
+        }
+
+        public void Dispose()
+        {
+            _fields = null;
+            if (_list != null)
+            {
+                _list.Dispose();
+                _list = null;
+            }
+        }
+    }
+
+    /// <summary>The fields of a remote list.</summary>
+    public class RemoteFieldCollection : IEnumerable<__nd840af5e531319a76129f339>
+    {
+        private readonly List<__nd840af5e531319a76129f339> _fields = new List<__nd840af5e531319a76129f339>();
+
+        public RemoteFieldCollection(SPFieldCollection fields)
+        {
+            foreach (SPField field in fields)
+            {
+                _fields.Add(new __nd840af5e531319a76129f339(field));
+            }
+        }
+
+        public int Count
+        {
+            get { return _fields.Count; }
+        }
+
+        /// <summary>The field with this internal name, else the one with this title; null when none.</summary>
+        public __nd840af5e531319a76129f339 __ne4c57ab5376b93f4b1464415(string name)
+        {
+            foreach (__nd840af5e531319a76129f339 field in _fields)
+            {
+                if (string.Equals(field.d6vDpZ(), name, StringComparison.Ordinal))
+                {
+                    return field;
+                }
+            }
+            foreach (__nd840af5e531319a76129f339 field in _fields)
+            {
+                if (string.Equals(field.ytPx1Z(), name, StringComparison.OrdinalIgnoreCase))
+                {
+                    return field;
+                }
+            }
+            return null;
+        }
+
+        public IEnumerator<__nd840af5e531319a76129f339> GetEnumerator()
+        {
+            return _fields.GetEnumerator();
+        }
+
+        IEnumerator IEnumerable.GetEnumerator()
+        {
+            return GetEnumerator();
+        }
+    }
+
+    /// <summary>A field (column) of a remote list.</summary>
+    public class __nd840af5e531319a76129f339
+    {
+        private readonly SPField _field;
+
+        public __nd840af5e531319a76129f339(SPField field)
+        {
+            _field = field;
+        }
+
+        /// <summary>The 032 field behind this one.</summary>
+        public SPField Field
+        {
+            get { return _field; }
+        }
+
+        /// <summary>Display name.</summary>
+        public string ytPx1Z()
+        {
+            return _field.DisplayName;
+        }
+
+        /// <summary>Internal name.</summary>
+        public string d6vDpZ()
+        {
+            return _field.InternalName;
+        }
+
+        /// <summary>Name used in log entries.</summary>
+        public string BYp5WZ()
+        {
+            return _field.InternalName;
+        }
+
+        /// <summary>Field type name (Text, Choice, MultiChoice, Lookup, …).</summary>
+        public string __nb0abfb095c5eae6afe17cf63()
+        {
+            return _field.Type;
+        }
+
+        /// <summary>The choice values of a choice field.</summary>
+        public StringCollection __nc7f9c0771b0438e0da885fae()
+        {
+            return _field.Choices ?? new StringCollection();
+        }
+
+        /// <summary>True for a lookup field, whose values depend on another list.</summary>
+        public bool __n2be1950d2dd4266c5f2a8466()
+        {
+            string type = _field.Type ?? string.Empty;
+            return type.Equals("Lookup", StringComparison.OrdinalIgnoreCase) || type.Equals("LookupMulti", StringComparison.OrdinalIgnoreCase);
+        }
+
+        /// <summary>For a dependent lookup field: the internal name of the lookup field it belongs to.</summary>
+        public string __n33dd9be01c7f2c7e64f0c2fe()
+        {
+            return _field.FieldRef;
+        }
+    }
+}
