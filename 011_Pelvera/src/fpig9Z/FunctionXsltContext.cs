@@ -13,7 +13,7 @@ namespace fpig9Z
         public override IXsltContextFunction ResolveFunction(string prefix, string name, XPathResultType[] ArgTypes)
         {
             string nsUri = LookupNamespace(prefix);
-            return new ar(name);
+            return new Pelvera.SharePoint.Core.Xslt.StringComparisonFunction(name);
         }
 
         public override IXsltContextVariable ResolveVariable(string prefix, string name)

@@ -10,6 +10,14 @@ namespace fpig9Z
 	/// </summary>
 	public sealed class LazyTask<T> : Lazy<Task<T>>
 	{
+		public LazyTask(Func<Task<T>> taskFactory) : base(taskFactory)
+		{
+		}
+
+		public LazyTask(Func<Task<T>> taskFactory, System.Threading.LazyThreadSafetyMode mode) : base(taskFactory, mode)
+		{
+		}
+
 		public TaskAwaiter<T> GetAwaiter()
 		{
 			return Value.GetAwaiter();

@@ -213,7 +213,7 @@ namespace Pelvera.SharePoint.Core
                         propertyRules.Append(searchRulesSettings.NoneOfTheseWords);
                     }
                 }
-                if (searchRulesSettings.searchScopeLevel == searchScopeLevel.SiteCollection)
+                if (searchRulesSettings.searchScopeLevel == ScopeLevel.CurrentSiteAndSubSite)
                 {
                     propertyRules.AppendFormat(" AND path:''{0}''",searchRulesSettings.WebUrl);
                 }
@@ -380,7 +380,7 @@ namespace Pelvera.SharePoint.Core
                         query.Append(searchRulesSettings.NoneOfTheseWords);
                     }
                 }
-                if (searchRulesSettings.searchScopeLevel == searchScopeLevel.SiteCollection)
+                if (searchRulesSettings.searchScopeLevel == ScopeLevel.CurrentSiteAndSubSite)
                 {
                     query.AppendFormat("+path:{0}", searchRulesSettings.WebUrl);
                 }

@@ -65,7 +65,7 @@ namespace Pelvera.SharePoint.Core
         /// </summary>
         internal static async Task<ClaimsContext> CreateContextCore(ClientApplicationContext appContext, Uri serviceUrl, string[] scopes)
         {
-            var authResult = await appContext.AuthenticateAsync(scopes);
+            var authResult = await appContext.AuthenticateAsync(scopes, new string[0]);
             if (authResult == null)
             {
                 return null;
@@ -111,7 +111,7 @@ namespace Pelvera.SharePoint.Core
                 {
                     // If authentication throws, _authResult and _core are left unchanged and false
                     // is returned.
-                    this._authResult = await _appContext.AuthenticateAsync(_scopes);
+                    this._authResult = await _appContext.AuthenticateAsync(_scopes, new string[0]);
                     var oldContext = this._core;
                     // A new client is built with the fresh bearer token before the old one is
                     // disposed, so _core never points to a disposed client. The replacement gets

@@ -142,7 +142,7 @@ namespace Pelvera.SharePoint.Core {
 
         public Task<ClaimsContext> CreateContextAsync(Uri serviceUrl, String[] scopes) {
 
-            return ClaimsContext.CreateAsync(this,serviceUrl,scopes);
+            return ClaimsContext.CreateContextCore(this,serviceUrl,scopes);
         }
 
         public Task<SPClaimsContext> CreateSharePointContextAsync(String url) {

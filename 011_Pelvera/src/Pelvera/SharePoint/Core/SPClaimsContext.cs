@@ -33,7 +33,7 @@ namespace Pelvera.SharePoint.Core
     /// cookies and forms-auth header. Build one through a CreateContextAsync overload so headers,
     /// version and the mounted web, site and user data are all set.
     /// </summary>
-    public class SPClaimsContext : HttpClient, ISoapWebRequestConfigurator
+    public partial class SPClaimsContext : HttpClient, ISoapWebRequestConfigurator
     {
         /// <summary>
         /// Throttle flag shared by every context in the process. A 429 or 503 sets it to 1, and

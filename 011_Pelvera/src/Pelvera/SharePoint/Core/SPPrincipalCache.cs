@@ -156,7 +156,7 @@ namespace Pelvera.SharePoint.Core
             // LoginName receives the email, while the claims login goes to Name.
             LoginName = user.Email;
             Email = user.Email;
-            Type = user.PrincipalType;
+            Type = (SPPrincipalType)user.PrincipalType;
             if (!String.IsNullOrEmpty(Name))
             {
                 this.TrimmedLoginName = SPClaimsContext.GetTrimmedLoginName(this.Name);

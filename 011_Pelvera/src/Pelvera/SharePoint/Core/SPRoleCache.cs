@@ -12,7 +12,7 @@ namespace Pelvera.SharePoint.Core
     /// <summary>
     /// Provides cache for PermissionSet.
     /// </summary>
-    public sealed class SPRoleCache
+    public sealed partial class SPRoleCache
     {
         /// <summary>
         /// Indicates the Permission ID.

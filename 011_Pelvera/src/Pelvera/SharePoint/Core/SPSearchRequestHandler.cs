@@ -10,6 +10,7 @@ namespace Pelvera.SharePoint.Core {
     using Pelvera.SharePoint.Core.EnterpriseSearchManagement;
 
     public class SPSearchRequestHandler : Query {
+        internal StringBuilder SearchQuery { get; private set; }
         private readonly SPClaimsContext context;
         private readonly RequestHandler requestHandler;
 
@@ -79,7 +80,7 @@ namespace Pelvera.SharePoint.Core {
                     searchQuery = new StringBuilder();
                     searchQuery.Append(owner.SearchQuery);
                     searchQuery.Append("&selectproperties='Title,Path,Description,contentclass,LastModifiedTime,Author'");
-                    searchQuery.Append("&startrow=" + owner.StartRow.ToString());
+                    searchQuery.Append("&startrow=" + owner.StartAt.ToString());
                     searchQuery.Append("&rowlimit=" + owner.RowLimit.ToString());
                     // Booleans are formatted through string.Format, which produces 'True' or
                     // 'False' inside the quotes.
@@ -270,7 +271,7 @@ namespace Pelvera.SharePoint.Core {
                     owner.BuildSearchQuery();
                     // The SOAP call reuses the context handler's cookies and credentials, so it
                     // carries the same authenticated session as the REST path.
-                    string queryResult = await SearchHelper.QueryAsync(new QueryService() { Url = context.Web.Url + "/_vti_bin/search.asmx", CookieContainer = context.Handler.CookieContainer, Credentials = context.Handler.Credentials }, owner.SearchQuery.ToString());
+                    string queryResult = await SearchHelper.QueryAsync(new QueryService() { Url = context.Web.Url + "/_vti_bin/search.asmx", CookieContainer = context.Handler.CookieContainer, Credentials = context.Handler.Credentials }, searchQuery.ToString());
                     await ProcessStandardSearchResult(queryResult, action);
                 } catch (Exception ex) {
                     LogManager.GetLogger().WriteError(Guid.Empty, "SPSearchService.SoapHandler", "GetItemsAsync", owner.SearchQuery.ToString(), ex.Message);
@@ -424,10 +425,10 @@ namespace Pelvera.SharePoint.Core {
                     searchQuery.Append("<QueryPacket xmlns='urn:Microsoft.Search.Query' Revision='1000'><Query domain='QDomain'><SupportedFormats><Format>urn:Microsoft.Search.Response.Document.Document</Format></SupportedFormats><Context>");
                     searchQuery.Append("<QueryText type='MSSQLFT'>");
                     string condition = string.Empty;
-                    if (string.IsNullOrWhiteSpace(searchQuery.ToString())) {
+                    if (string.IsNullOrWhiteSpace(owner.SearchQuery.ToString())) {
                         searchQuery.Append("Select title,path,description,contentclass,author,lastmodifiedtime from scope()");
                     } else {
-                        searchQuery.Append("Select title,path,description,contentclass,author,lastmodifiedtime from scope() where (" + searchQuery.ToString() + ")");
+                        searchQuery.Append("Select title,path,description,contentclass,author,lastmodifiedtime from scope() where (" + owner.SearchQuery.ToString() + ")");
                     }
                     SearchResultType searchResultType = SearchResultType.AllResults;
                     if (searchResultType != SearchResultType.AllResults && !string.IsNullOrWhiteSpace(GetSearchCondition(searchResultType))) {
@@ -441,16 +442,16 @@ namespace Pelvera.SharePoint.Core {
                     searchQuery.Append("</QueryText></Context>");
                     // StartAt and Count take their values from the owner's StartRow and RowLimit,
                     // the same values the REST query string uses.
-                    searchQuery.Append("<Range><StartAt>" + owner.StartRow.ToString() + "</StartAt>");
+                    searchQuery.Append("<Range><StartAt>" + owner.StartAt.ToString() + "</StartAt>");
                     searchQuery.Append("<Count>" + owner.RowLimit.ToString() + "</Count></Range>");
                     // Booleans are lower-cased to "true" or "false" for the XML query packet.
                     searchQuery.Append("<EnableStemming>" + Convert.ToString(owner.EnableStemming).ToLower() + "</EnableStemming>");
                     searchQuery.Append("<TrimDuplicates>" + Convert.ToString(owner.TrimDuplicates).ToLower() + "</TrimDuplicates>");
                     searchQuery.Append("<IncludeRelevanceResults>" + Convert.ToString(owner.IncludeRelevanceResults).ToLower() + "</IncludeRelevanceResults>");
                     searchQuery.Append("<IgnoreAllNoiseQuery>" + Convert.ToString(owner.IgnoreAllNoiseQuery).ToLower() + "</IgnoreAllNoiseQuery>");
-                    searchQuery.Append("<ImplicitAndBehavior>" + Convert.ToString(owner.ImplicitAndBehavior).ToLower() + "</ImplicitAndBehavior>");
+                    searchQuery.Append("<ImplicitAndBehavior>" + Convert.ToString(owner.ImplicitAndBehaviour).ToLower() + "</ImplicitAndBehavior>");
                     searchQuery.Append("<IncludeSpecialTermResults>" + Convert.ToString(owner.IncludeSpecialTermResults).ToLower() + "</IncludeSpecialTermResults>");
-                    searchQuery.Append("<IncludeHighConfidenceResults>" + Convert.ToString(owner.IncludeHighConfidenceResults).ToLower() + "</IncludeHighConfidenceResults>");
+                    searchQuery.Append("<IncludeHighConfidenceResults>" + Convert.ToString(owner.HighConfidenceDefinitionResults).ToLower() + "</IncludeHighConfidenceResults>");
                     searchQuery.Append("</Query></QueryPacket>");
                 } catch (Exception ex) {
                     LogManager.GetLogger().WriteError(Guid.Empty, "SPSearchRequestHandler.SoapHandler", "BuildSearchQuery", ex.Message);

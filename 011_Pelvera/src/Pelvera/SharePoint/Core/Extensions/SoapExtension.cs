@@ -3,11 +3,11 @@ using System.Threading.Tasks;
 
 namespace Pelvera.SharePoint.Core.Extensions
 {
-    public static class SoapExtension
+    public static partial class SoapExtension
     {
-        public static TaskCompletionSource<T> CreateSource<T>()
+        public static SoapRequestCompletionSource<T> CreateSource<T>()
         {
-            return new TaskCompletionSource<T>();
+            return new SoapRequestCompletionSource<T>();
         }
 
         /// <summary>

@@ -3,7 +3,7 @@ using System.Xml;
 
 namespace Pelvera.SharePoint.Core.Extensions
 {
-    public static class XPathNavigatorExtension
+    public static partial class XPathNavigatorExtension
     {
         /// <summary>
         /// Lets a missing node from SelectSingleNode read as an empty string.

@@ -3,7 +3,7 @@ using System.Xml;
 using Pelvera.SharePoint.Core.Extensions;
 
 namespace Pelvera.SharePoint.Core.ListManagement {
-  public static class ListsHelper {
+  public static partial class ListsHelper {
     /// <summary>
     /// [Pure SHAREPOINT]
     /// This method will return the list information for the specified list.

@@ -19,7 +19,7 @@ namespace Pelvera.SharePoint.Core.OneDrive
         /// resolves its addresses before handing it back. Returns null when the sign-in result is
         /// null.
         /// </summary>
-        internal static async Task<M365Context> zz(ClientApplicationContext appContext, bool isOneDrive, string[] scopes)
+        internal static async Task<M365Context> CreateAsync(ClientApplicationContext appContext, bool isOneDrive, string[] scopes)
         {
             var authResult = await appContext.AuthenticateAsync(scopes, new string[0]);
 
@@ -68,7 +68,7 @@ namespace Pelvera.SharePoint.Core.OneDrive
 
                 // ResponseHeadersRead returns as soon as the headers arrive, so the response must
                 // stay undisposed until the body has been read inside the using block.
-                var usersMemberOfRestResponseMessage = await sn.GetAsync(string.Format("v1.0/users/{0}/memberOf", so.UniqueId), HttpCompletionOption.ResponseHeadersRead);
+                var usersMemberOfRestResponseMessage = await _core.GetAsync(string.Format("v1.0/users/{0}/memberOf", _authResult.UniqueId), HttpCompletionOption.ResponseHeadersRead);
 
                 using (usersMemberOfRestResponseMessage)
                 {
@@ -163,7 +163,7 @@ namespace Pelvera.SharePoint.Core.OneDrive
             string personalSiteUrl = string.Empty;
             try
             {
-                using (var httpResponseMessage = await sn.GetAsync("v1.0/me/drives", HttpCompletionOption.ResponseHeadersRead))
+                using (var httpResponseMessage = await _core.GetAsync("v1.0/me/drives", HttpCompletionOption.ResponseHeadersRead))
                 {
                     if (httpResponseMessage.IsSuccessStatusCode)
                     {
@@ -196,7 +196,7 @@ namespace Pelvera.SharePoint.Core.OneDrive
             string tenantDefaultSiteUrl = string.Empty;
             try
             {
-                using (var httpResponseMessage = await sn.GetAsync("v1.0/sites/root", HttpCompletionOption.ResponseHeadersRead))
+                using (var httpResponseMessage = await _core.GetAsync("v1.0/sites/root", HttpCompletionOption.ResponseHeadersRead))
                 {
                     if (httpResponseMessage.IsSuccessStatusCode)
                     {
@@ -238,7 +238,7 @@ namespace Pelvera.SharePoint.Core.OneDrive
         {
             get
             {
-                return sl;
+                return _accountName;
             }
         }
 
@@ -257,7 +257,7 @@ namespace Pelvera.SharePoint.Core.OneDrive
         {
             get
             {
-                return sn;
+                return _core;
             }
         }
         #endregion

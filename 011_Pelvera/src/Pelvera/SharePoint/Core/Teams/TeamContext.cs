@@ -62,7 +62,7 @@ namespace Pelvera.SharePoint.Core.Teams
             if (String.IsNullOrWhiteSpace(TenantId))
             {
                 var tid = await GetTenantIdAsync();
-                TenantId = tid.ToString();
+                _tenantId = tid.ToString();
             }
 
             // False when the root site lookup failed, since errors there are logged and an empty
@@ -196,6 +196,6 @@ namespace Pelvera.SharePoint.Core.Teams
 
         public Task<string> TeamsSchemaJson { get => GetTeamsSchemaJsonAsync(); }
 
-        public string UserName => User;
+        public string UserName => _accountName;
     }
 }

@@ -12,7 +12,7 @@ namespace Pelvera.SharePoint.Core.Utilities
             LookupNamespace(prefix);
 
             // Every function name resolves this way, whatever its prefix or argument types.
-            return new EXPathXsltContextFunction(name);
+            return new Pelvera.SharePoint.Core.Xslt.StringComparisonFunction(name);
         }
 
         public override IXsltContextVariable ResolveVariable(string prefix, string name)

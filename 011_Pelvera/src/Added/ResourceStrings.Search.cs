@@ -1,0 +1,101 @@
+// String table of this part (App.Principals.Resources.ResourceStrings, read by SearchQueryBuilder2). Its texts are not in the first commit: each member is a
+// placeholder that returns its own name, written as the callers call it.
+
+namespace App.Principals.Resources
+{
+    public static class ResourceStrings
+    {
+        public static string eeh() => nameof(eeh);
+        public static string eei() => nameof(eei);
+        public static string eej() => nameof(eej);
+        public static string eek() => nameof(eek);
+        public static string eel() => nameof(eel);
+        public static string eem() => nameof(eem);
+        public static string een() => nameof(een);
+        public static string ehw() => nameof(ehw);
+        public static string emh() => nameof(emh);
+        public static string emi() => nameof(emi);
+        public static string emj() => nameof(emj);
+        public static string emk() => nameof(emk);
+        public static string eml() => nameof(eml);
+        public static string emm() => nameof(emm);
+        public static string emn() => nameof(emn);
+        public static string emo() => nameof(emo);
+        public static string emp() => nameof(emp);
+        public static string emq() => nameof(emq);
+        public static string ems() => nameof(ems);
+        public static string emt() => nameof(emt);
+        public static string emu() => nameof(emu);
+        public static string emv() => nameof(emv);
+        public static string emw() => nameof(emw);
+        public static string emx() => nameof(emx);
+        public static string emy() => nameof(emy);
+        public static string emz() => nameof(emz);
+        public static string ena() => nameof(ena);
+        public static string enb() => nameof(enb);
+        public static string enc() => nameof(enc);
+        public static string end() => nameof(end);
+        public static string ene() => nameof(ene);
+        public static string enf() => nameof(enf);
+        public static string eng() => nameof(eng);
+        public static string enh() => nameof(enh);
+        public static string eni() => nameof(eni);
+        public static string enj() => nameof(enj);
+        public static string enk() => nameof(enk);
+        public static string enl() => nameof(enl);
+        public static string enm() => nameof(enm);
+        public static string enn() => nameof(enn);
+        public static string eno() => nameof(eno);
+        public static string fda() => nameof(fda);
+        public static string fdb() => nameof(fdb);
+        public static string fdc() => nameof(fdc);
+        public static string fdd() => nameof(fdd);
+        public static string fdg() => nameof(fdg);
+        public static string fdh() => nameof(fdh);
+        public static string fdi() => nameof(fdi);
+        public static string fdj() => nameof(fdj);
+        public static string fdk() => nameof(fdk);
+        public static string fdl() => nameof(fdl);
+        public static string fdm() => nameof(fdm);
+        public static string fdn() => nameof(fdn);
+        public static string fdo() => nameof(fdo);
+        public static string fdp() => nameof(fdp);
+        public static string fdq() => nameof(fdq);
+        public static string fdr() => nameof(fdr);
+        public static string fds() => nameof(fds);
+        public static string fdt() => nameof(fdt);
+        public static string fdu() => nameof(fdu);
+        public static string fdv() => nameof(fdv);
+        public static string fdw() => nameof(fdw);
+        public static string fdx() => nameof(fdx);
+        public static string fdy() => nameof(fdy);
+        public static string fdz() => nameof(fdz);
+        public static string fea() => nameof(fea);
+        public static string feb() => nameof(feb);
+        public static string fec() => nameof(fec);
+        public static string fed() => nameof(fed);
+        public static string fee() => nameof(fee);
+        public static string fef() => nameof(fef);
+        public static string feg() => nameof(feg);
+        public static string feh() => nameof(feh);
+        public static string fei() => nameof(fei);
+        public static string fej() => nameof(fej);
+        public static string fek() => nameof(fek);
+        public static string fel() => nameof(fel);
+        public static string fem() => nameof(fem);
+        public static string fen() => nameof(fen);
+        public static string feo() => nameof(feo);
+        public static string fep() => nameof(fep);
+        public static string feq() => nameof(feq);
+        public static string fer() => nameof(fer);
+        public static string fes() => nameof(fes);
+        public static string fet() => nameof(fet);
+        public static string feu() => nameof(feu);
+        public static string fev() => nameof(fev);
+        public static string few() => nameof(few);
+        public static string fex() => nameof(fex);
+        public static string fey() => nameof(fey);
+        public static string fez() => nameof(fez);
+        public static string fxi() => nameof(fxi);
+    }
+}
