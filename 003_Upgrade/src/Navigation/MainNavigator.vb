@@ -8,9 +8,9 @@ Namespace Navigation
 
         Private _options As Global.Options.AppOptions
         Private _progressView As Global.Upgrade.UpgradeProgressView
-        Private _callbackHandler As Global.Hosting.ICallbackHandler
+        Private _callbackHandler As Global.Callbacks.ICallbackHandler
 
-        Sub New(ByVal mainPanel As System.Windows.Forms.Panel, ByVal app As Global.Options.AppOptions, ByVal unexecutedTaskManager As Global.Hosting.ICallbackHandler)
+        Sub New(ByVal mainPanel As System.Windows.Forms.Panel, ByVal app As Global.Options.AppOptions, ByVal unexecutedTaskManager As Global.Callbacks.ICallbackHandler)
             MyBase.New(mainPanel)
             MyBase.IsWelcomeViewAttached = True
             Me._options = app
@@ -21,10 +21,10 @@ Namespace Navigation
         ''' The order of these calls sets the page order: location, overview, selection, progress.
         ''' </summary>
         Protected Overrides Sub Initialize()
-            MyBase.ViewList.AddLast(Global.Upgrade.StringTable.Ї)
-            MyBase.ViewList.AddLast(Global.Upgrade.StringTable.Ј)
-            MyBase.ViewList.AddLast(Global.Upgrade.StringTable.Љ)
-            MyBase.ViewList.AddLast(Global.Upgrade.StringTable.Њ)
+            MyBase.ViewNames.AddLast(Global.Upgrade.StringTable.Ї)
+            MyBase.ViewNames.AddLast(Global.Upgrade.StringTable.Ј)
+            MyBase.ViewNames.AddLast(Global.Upgrade.StringTable.Љ)
+            MyBase.ViewNames.AddLast(Global.Upgrade.StringTable.Њ)
         End Sub
 
         Protected Overrides Function CreateFormView(ByVal viewName As String) As Pelvera.Windows.Application.UI.FormView

@@ -121,7 +121,7 @@ Friend Class CleanupOptionsPage
             settings.CleanupWorkerFiles = CleanupWorkerFilesOption.Checked
             settings.UninstallProduct = UninstallProductOption.Checked
         Catch ex As Exception
-            Logging.Logger.GetInstance().WriteToLog(ResourceStrings.CleanupOptionsPageName(), ResourceStrings.SaveMethodName(), ex.Message)
+            Logging.AppLogger.Instance.WriteToLog(ResourceStrings.CleanupOptionsPageName(), ResourceStrings.SaveMethodName(), ex.Message)
         Finally
             ' Runs even if copying a value fails. That failure is only logged, so the settings may
             ' be partly updated.

@@ -135,7 +135,7 @@ Friend Class CleanupProgressPage
         If settings.CleanupScheduledTasks = True Or settings.CleanupWorkerFiles = True Then
             Try
                 OnProcessStatusUpdate(ResourceStrings.RemovingScheduledTasksStatus())
-                Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.Initialize(System.Windows.Forms.Application.StartupPath & ResourceStrings.TaskSettingsRelativePath())
+                Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.ScheduleTaskRunnerAbsolutePath = System.Windows.Forms.Application.StartupPath & ResourceStrings.TaskSettingsRelativePath()
                 'Get the list of all directories inside the common data folder.
                 If System.IO.Directory.Exists(Utilities.ApplicationPaths.CommonDataFolder()) Then
                     ' Each subfolder of the common data folder is treated as a task name. If the
@@ -147,23 +147,23 @@ Friend Class CleanupProgressPage
                         taskName = applicationFolder.Substring(applicationFolder.LastIndexOf(ResourceStrings.PathSeparator()) + 1)
                         Try
                             ' A running task is left in place without counting as a failure.
-                            If Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.TaskExists(taskName, True) = True And Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsTaskRunning(taskName) = False Then
+                            If Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsTaskExists(taskName, True) = True And Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsTaskRunning(taskName) = False Then
                                 OnProcessStatusUpdate(String.Format(ResourceStrings.DeletingTaskStatusFormat(), taskName))
-                                Logging.Logger.GetInstance().WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanScheduledTasksMethodName(), String.Format(ResourceStrings.DeletingTaskStatusFormat(), taskName))
+                                Logging.AppLogger.Instance.WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanScheduledTasksMethodName(), String.Format(ResourceStrings.DeletingTaskStatusFormat(), taskName))
                                 Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.DeleteTask(taskName)
                             End If
                         Catch ex As Exception
                             ' One failed task is logged and the loop moves on, but the whole step
                             ' then returns False.
                             success = False
-                            Logging.Logger.GetInstance().WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanScheduledTasksMethodName(), taskName, ex.Message)
+                            Logging.AppLogger.Instance.WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanScheduledTasksMethodName(), taskName, ex.Message)
                         End Try
                     Next
 
                 End If
             Catch ex As Exception
                 success = False
-                Logging.Logger.GetInstance().WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanScheduledTasksMethodName(), ex.Message)
+                Logging.AppLogger.Instance.WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanScheduledTasksMethodName(), ex.Message)
             End Try
         End If
         Return success
@@ -178,23 +178,23 @@ Friend Class CleanupProgressPage
         If settings.CleanupStoredProfiles = True Then
             Try
                 OnProcessStatusUpdate(ResourceStrings.RemovingProfilesStatus())
-                Dim allfiles() As String = Utilities.ProfileStore.GetProfileFiles(False)
+                Dim allfiles() As String = Pelvera.DMS.ProfileManagerBase.GetProfiles(False)
                 ' A failed profile deletion is logged, the rest are still tried, and the step
                 ' returns False.
                 For Each file As String In allfiles
                     Try
                         OnProcessStatusUpdate(String.Format(ResourceStrings.DeletingProfileStatusFormat(), file))
-                        Logging.Logger.GetInstance().WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanStoredProfilesMethodName(), String.Format(ResourceStrings.DeletingProfileLogFormat(), file))
-                        Utilities.ProfileStore.DeleteProfile(file)
+                        Logging.AppLogger.Instance.WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanStoredProfilesMethodName(), String.Format(ResourceStrings.DeletingProfileLogFormat(), file))
+                        Pelvera.DMS.ProfileManagerBase.RemoveProfile(file)
                     Catch ex As Exception
                         success = False
-                        Logging.Logger.GetInstance().WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanStoredProfilesMethodName(), file, ex.Message)
+                        Logging.AppLogger.Instance.WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanStoredProfilesMethodName(), file, ex.Message)
                     End Try
                 Next
 
             Catch ex As Exception
                 success = False
-                Logging.Logger.GetInstance().WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanStoredProfilesMethodName(), ex.Message)
+                Logging.AppLogger.Instance.WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.CleanStoredProfilesMethodName(), ex.Message)
             Finally
             End Try
         End If
@@ -242,7 +242,7 @@ Friend Class CleanupProgressPage
                     System.IO.File.Delete(Utilities.ApplicationPaths.InstallationFolder() & ResourceStrings.ProductSecondaryFileName())
                 End If
             Catch ex As Exception
-                Logging.Logger.GetInstance().WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.DeleteCleanupFilesMethodName(), ex.Message)
+                Logging.AppLogger.Instance.WriteToLog(ResourceStrings.CleanupLogSource(), ResourceStrings.DeleteCleanupFilesMethodName(), ex.Message)
             Finally
                 ' Runs even after a failed delete. The current directory then points at the
                 ' Desktop rather than a folder that may have been removed.
@@ -257,20 +257,20 @@ Friend Class CleanupProgressPage
     Public Event ProcessStatusUpdate(ByVal obj As Object, ByVal args As ProcessStatusEventArgs) Implements IProcessStatusUpdatable.ProcessStatusUpdate
 
 
-    Public Sub OnProcessStatusUpdate(ByVal statusText As String)
+    Public Sub OnProcessStatusUpdate(ByVal statusText As String) Implements IProcessStatusUpdatable.OnProcessStatusUpdate
         RaiseEvent ProcessStatusUpdate(Me, New ProcessStatusEventArgs(statusText))
     End Sub
 
-    Public Sub OnProcessStatusUpdate(ByVal statusText As String, ByVal percentageCompleted As Integer)
+    Public Sub OnProcessStatusUpdate(ByVal statusText As String, ByVal percentageCompleted As Integer) Implements IProcessStatusUpdatable.OnProcessStatusUpdate
         RaiseEvent ProcessStatusUpdate(Me, New ProcessStatusEventArgs(statusText, percentageCompleted))
     End Sub
 
     Private Sub OnStatusUpdated(ByVal sender As Object, ByVal args As ProcessStatusEventArgs) Handles updatableObject.ProcessStatusUpdate
-        CleanupProcessLabel.Text = args.GetStatusText()
+        CleanupProcessLabel.Text = args.StatusText
         CleanupProcessLabel.Refresh()
         ' Marquee style does not draw Value, but the setter still rejects values outside Minimum
         ' to Maximum, which default to 0 to 100.
-        CleanupProgress.Value = args.GetPercentageCompleted()
+        CleanupProgress.Value = args.PercentageCompleted
     End Sub
 #End Region
 End Class

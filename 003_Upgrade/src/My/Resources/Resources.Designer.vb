@@ -39,5 +39,23 @@ Namespace My.Resources
                 resourceCulture = value
             End Set
         End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to DocKITWindow.
+        '''</summary>
+        Friend ReadOnly Property DocKITWindow() As String
+            Get
+                Return ResourceManager.GetString("DocKITWindow", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to ToCommonInfo.
+        '''</summary>
+        Friend ReadOnly Property ToCommonInfo() As String
+            Get
+                Return ResourceManager.GetString("ToCommonInfo", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace

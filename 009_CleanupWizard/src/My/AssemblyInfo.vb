@@ -1,0 +1,3 @@
+Imports System.Runtime.CompilerServices
+
+<Assembly: InternalsVisibleTo("CleanupWizard.Tests")>
