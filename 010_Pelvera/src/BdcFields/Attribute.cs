@@ -8,9 +8,9 @@ using System.Web;
 using Logging;
 using ResourceStrings = Resources.ResourceStrings;
 
-using BDCFieldsResolver = Pelvera.DocKIT.Importing.BdcResolveManagement.BDCFieldsResolver;
-using ResolveStatus = Pelvera.DocKIT.Importing.BdcResolveManagement.ResolveStatus;
-using ResolveResult = Pelvera.DocKIT.Importing.BdcResolveManagement.ResolveResult;
+using BDCFieldsResolver = Pelvera.Dockit.Importing.BdcResolveManagement.BDCFieldsResolver;
+using ResolveStatus = Pelvera.Dockit.Importing.BdcResolveManagement.ResolveStatus;
+using ResolveResult = Pelvera.Dockit.Importing.BdcResolveManagement.ResolveResult;
 #region "Attribute Processing"
 
 namespace BdcFields {

@@ -10,7 +10,7 @@ using Evaluation;
 using Hosting;
 using Logging;
 using MetadataImport;
-using Pelvera.DocKIT.Importing.Remoting;
+using Pelvera.Dockit.Importing.Remoting;
 
 namespace BdcFields
 {
@@ -1754,7 +1754,7 @@ namespace BdcFields
         {
             AuthenticationMode vAuthenticationMode = AuthenticationMode.Windows;
 
-            Pelvera.DocKIT.Importing.AuthenticationManagement.Authentication vAuthWeb = null;
+            Pelvera.Dockit.Importing.AuthenticationManagement.Authentication vAuthWeb = null;
 
             string vWebServiceUrl = String.Empty;
 
@@ -1768,7 +1768,7 @@ namespace BdcFields
                     vWebServiceUrl = vWebServiceUrl.Substring(0, vWebServiceUrl.LastIndexOf(ResourceStrings.PathSeparator()));
                 }
 
-                vAuthWeb = new Pelvera.DocKIT.Importing.AuthenticationManagement.Authentication();
+                vAuthWeb = new Pelvera.Dockit.Importing.AuthenticationManagement.Authentication();
                 vAuthWeb.Url = vWebServiceUrl + ResourceStrings.AuthServicePath();
                 vAuthWeb.Credentials = m_Credentials;
 
@@ -1802,7 +1802,7 @@ namespace BdcFields
             if (Mode == AuthenticationMode.Forms)
             {
                 System.Net.Cookie vCookie = null;
-                Pelvera.DocKIT.Importing.AuthenticationManagement.Authentication vAuthWeb = null;
+                Pelvera.Dockit.Importing.AuthenticationManagement.Authentication vAuthWeb = null;
                 // Forms sign-in requires m_Credentials to be a NetworkCredential. This cast is
                 // outside the try, so any other credential type throws to the caller.
                 System.Net.NetworkCredential vUPC = (System.Net.NetworkCredential)m_Credentials;
@@ -1818,14 +1818,14 @@ namespace BdcFields
                         vWebServiceUrl = vWebServiceUrl.Substring(0, vWebServiceUrl.LastIndexOf(ResourceStrings.PathSeparator()));
                     }
 
-                    vAuthWeb = new Pelvera.DocKIT.Importing.AuthenticationManagement.Authentication();
+                    vAuthWeb = new Pelvera.Dockit.Importing.AuthenticationManagement.Authentication();
                     vAuthWeb.Url = vWebServiceUrl + ResourceStrings.AuthServicePath();
                     vAuthWeb.Credentials = m_Credentials;
                     vAuthWeb.CookieContainer = new System.Net.CookieContainer();
 
-                    Pelvera.DocKIT.Importing.AuthenticationManagement.LoginResult vLoginResult = vAuthWeb.Login(vUPC.UserName, vUPC.Password);
+                    Pelvera.Dockit.Importing.AuthenticationManagement.LoginResult vLoginResult = vAuthWeb.Login(vUPC.UserName, vUPC.Password);
 
-                    if (vLoginResult.ErrorCode == Pelvera.DocKIT.Importing.AuthenticationManagement.LoginErrorCode.NoError)
+                    if (vLoginResult.ErrorCode == Pelvera.Dockit.Importing.AuthenticationManagement.LoginErrorCode.NoError)
                     {
                         System.Net.CookieContainer oCC = vAuthWeb.CookieContainer;
                         // Cookies are looked up under the URL as passed in, not the trimmed one.

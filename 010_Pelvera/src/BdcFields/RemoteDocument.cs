@@ -25,13 +25,13 @@ namespace BdcFields
     {
         private SiteContext site;
 
-        private Pelvera.DocKIT.Importing.Remoting.Status status;
+        private Pelvera.Dockit.Importing.Remoting.Status status;
         private string path;
         private bool isCheckedOut;
         private string checkedOutBy;
         private string checkInComment;
         private string dateFormat;
-        private Pelvera.DocKIT.Importing.Remoting.UserIDQueryType userIdQuery;
+        private Pelvera.Dockit.Importing.Remoting.UserIDQueryType userIdQuery;
         private string lastResult = string.Empty;
         private string author;
         private string fileName;
@@ -48,7 +48,7 @@ namespace BdcFields
             : base()
         {
             site = siteContext;
-            status = Pelvera.DocKIT.Importing.Remoting.Status.NotVerified;
+            status = Pelvera.Dockit.Importing.Remoting.Status.NotVerified;
             path = documentPath;
             unresolvedFields = new List<BdcField>();
             metadata = new NameValueCollection();
@@ -65,7 +65,7 @@ namespace BdcFields
             set { dateFormat = value; }
         }
 
-        public Pelvera.DocKIT.Importing.Remoting.UserIDQueryType UserIdQuery
+        public Pelvera.Dockit.Importing.Remoting.UserIDQueryType UserIdQuery
         {
             get { return userIdQuery; }
             set { userIdQuery = value; }
@@ -79,9 +79,9 @@ namespace BdcFields
         {
             get
             {
-                if (status == Pelvera.DocKIT.Importing.Remoting.Status.NotVerified)
+                if (status == Pelvera.Dockit.Importing.Remoting.Status.NotVerified)
                     LoadStatus();
-                return (status == Pelvera.DocKIT.Importing.Remoting.Status.Exists);
+                return (status == Pelvera.Dockit.Importing.Remoting.Status.Exists);
             }
         }
         public string Path
@@ -200,12 +200,12 @@ namespace BdcFields
             if (directCheckIn == true)
                 return site.WGiE2Z.anc(path, comment);
             else
-                return site.tb(path, comment, Pelvera.DocKIT.Importing.Remoting.CheckInType.MinorCheckin);
+                return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MinorCheckin);
         }
 
         public bool CheckInOverwrite(string comment)
         {
-            return site.tb(path, comment, Pelvera.DocKIT.Importing.Remoting.CheckInType.OverwriteCheckin);
+            return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.OverwriteCheckin);
         }
 
         public bool Delete()
@@ -229,7 +229,7 @@ namespace BdcFields
 
         public bool CheckInMajor(string comment)
         {
-            return site.tb(path, comment, Pelvera.DocKIT.Importing.Remoting.CheckInType.MajorCheckin);
+            return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MajorCheckin);
         }
 
         public bool UndoCheckOut()
@@ -794,7 +794,7 @@ namespace BdcFields
                             // available, the value is reported as unsupported.
                             if (field.Context.Eqk0U != null && field.Context.Eqk0U.dbn == true)
                             {
-                                Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails termDetails;
+                                Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails termDetails;
 
                                 termDetails = FindTerm(field, termText, termLimit);
                                 // Missing terms are created only when the field allows appending.
@@ -983,7 +983,7 @@ namespace BdcFields
                                 {
                                     foreach (string term in terms)
                                     {
-                                        Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails termDetails;
+                                        Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails termDetails;
 
                                         termDetails = FindTerm(field, term, termLimit);
                                         if (termDetails == null && field.AllowsAppend)
@@ -1205,11 +1205,11 @@ namespace BdcFields
         /// when its parent path, with λ turned into ь and KeyField prefixed when the input was,
         /// matches case-insensitively. Any failure returns null.
         /// </summary>
-        private static Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails FindTerm(BdcField field, string termPath, int limit)
+        private static Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails FindTerm(BdcField field, string termPath, int limit)
         {
             string trimmedPath = string.Empty;
             bool hasParent = false;
-            Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails found = null;
+            Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails found = null;
             string termName = string.Empty;
             string parentPath = string.Empty;
             string candidateParent = string.Empty;
@@ -1233,13 +1233,13 @@ namespace BdcFields
 
                     // The lookup key is the last path segment only. Parent matching is done
                     // client-side on the candidates returned, up to limit.
-                    Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.Eqk0U.zz(new Guid(field.Context.deo), field.Name, termName, limit);
+                    Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails[] candidates = field.Context.Eqk0U.zz(new Guid(field.Context.deo), field.Name, termName, limit);
 
                     if (candidates != null && candidates.Length > 0)
                     {
                         if (hasParent == true)
                         {
-                            foreach (Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails candidate in candidates)
+                            foreach (Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails candidate in candidates)
                             {
                                 string candidatePath = string.Empty;
                                 candidateParent = string.Empty;
@@ -1293,9 +1293,9 @@ namespace BdcFields
         /// ApplicationException for any other failure. When the whole path already exists, nothing
         /// is created and null is returned.
         /// </summary>
-        internal static Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails ResolveTermDetails(BdcField field, string termPath)
+        internal static Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails ResolveTermDetails(BdcField field, string termPath)
         {
-            Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails result = null;
+            Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails result = null;
             string errorMessage = string.Empty;
 
             if (field != null && field.AllowsAppend == true)
@@ -1350,7 +1350,7 @@ namespace BdcFields
                         // KeyField+ь+a+ь+b.
                         currentPath = field.KeyField + ResourceStrings.ь() + String.Join(ResourceStrings.ь(), parts, 0, level + 1);
 
-                        Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails existing = FindTerm(field, currentPath, termLimit);
+                        Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails existing = FindTerm(field, currentPath, termLimit);
                         if (existing == null)
                         {
                             // The first missing level starts the remainder. For example, if b is
@@ -1517,7 +1517,7 @@ namespace BdcFields
         {
             if (site.WGiE2Z.JDuol(path) == true)
             {
-                status = Pelvera.DocKIT.Importing.Remoting.Status.NotFound;
+                status = Pelvera.Dockit.Importing.Remoting.Status.NotFound;
                 return true;
             }
 
@@ -1529,7 +1529,7 @@ namespace BdcFields
         /// </summary>
         public void ResetStatus()
         {
-            status = Pelvera.DocKIT.Importing.Remoting.Status.NotVerified;
+            status = Pelvera.Dockit.Importing.Remoting.Status.NotVerified;
         }
 
         /// <summary>
@@ -1540,9 +1540,9 @@ namespace BdcFields
         public string GetListItemValue(string listName, string valueName)
         {
             string itemRef, itemId, itemUniqueId;
-            Pelvera.DocKIT.Importing.ListManagement.Lists listService;
+            Pelvera.Dockit.Importing.ListManagement.Lists listService;
 
-            listService = new Pelvera.DocKIT.Importing.ListManagement.Lists();
+            listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
             listService.Url = site.czh + ResourceStrings.arm();
             listService.Credentials = site.Kvmqi;
             site.WGiE2Z.ant(listService);
@@ -1645,24 +1645,24 @@ namespace BdcFields
         {
             NameValueCollection properties = null;
 
-            status = Pelvera.DocKIT.Importing.Remoting.Status.NotVerified;
+            status = Pelvera.Dockit.Importing.Remoting.Status.NotVerified;
             try
             {
                 site.WGiE2Z.pJdFkZ(path, out properties);
             }
             catch (Exception ex)
             {
-                status = Pelvera.DocKIT.Importing.Remoting.Status.NotFound;
+                status = Pelvera.Dockit.Importing.Remoting.Status.NotFound;
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.э(), ResourceStrings.bhk(), ex.Message);
             }
 
             if (properties != null)
             {
                 if (Array.IndexOf(properties.AllKeys, ResourceStrings.а()) == -1)
-                    status = Pelvera.DocKIT.Importing.Remoting.Status.NotFound;
+                    status = Pelvera.Dockit.Importing.Remoting.Status.NotFound;
                 else
                 {
-                    status = Pelvera.DocKIT.Importing.Remoting.Status.Exists;
+                    status = Pelvera.Dockit.Importing.Remoting.Status.Exists;
 
                     if (Array.IndexOf(properties.AllKeys, ResourceStrings.bph()) == -1)
                     {
@@ -1713,7 +1713,7 @@ namespace BdcFields
         /// </summary>
         private string LookupListItemId(BdcField field, string value, out string itemId)
         {
-            Pelvera.DocKIT.Importing.ListManagement.Lists listService = null;
+            Pelvera.Dockit.Importing.ListManagement.Lists listService = null;
             XmlDocument requestDocument, responseDocument;
             XmlNode query = null, queryOptions, viewFields, result;
             string error = string.Empty;
@@ -1743,7 +1743,7 @@ namespace BdcFields
                     queryOptions = requestDocument.CreateElement(ResourceStrings.ґ());
                     queryOptions.InnerXml = ResourceStrings.Ғ();
 
-                    listService = new Pelvera.DocKIT.Importing.ListManagement.Lists();
+                    listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
                     listService.Url = site.czh + ResourceStrings.ғ();
                     listService.Credentials = site.Kvmqi;
                     site.WGiE2Z.ant(listService);
@@ -1796,7 +1796,7 @@ namespace BdcFields
 
         private string ResolveUserOrGroup(BdcField field, string value, out string principalId)
         {
-            Pelvera.DocKIT.Importing.UserGroupManagement.UserGroup userGroupService = null;
+            Pelvera.Dockit.Importing.UserGroupManagement.UserGroup userGroupService = null;
             string error = string.Empty;
 
             principalId = ResourceStrings.Щ();
@@ -1807,7 +1807,7 @@ namespace BdcFields
                     error = site.QneZzZ(value, out principalId);
                 if (principalId == ResourceStrings.Щ())
                 {
-                    userGroupService = new Pelvera.DocKIT.Importing.UserGroupManagement.UserGroup();
+                    userGroupService = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();
                     userGroupService.Url = site.czh + ResourceStrings.ё();
                     userGroupService.Credentials = site.Kvmqi;
                     site.WGiE2Z.ant(userGroupService);

@@ -27,7 +27,7 @@ namespace BdcFields
 
         private DataTable userTable; private DataTable groupTable;
 
-        private Dictionary<string, Pelvera.DocKIT.Importing.DocKITListManagement12.SPGlobalAudience> audiences;
+        private Dictionary<string, Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience> audiences;
 
         private bool hasLicense = false; private bool preferRawNames = true;
 
@@ -261,7 +261,7 @@ namespace BdcFields
             SiteContext site = null;
 
             // Initialize webs management
-            Pelvera.DocKIT.Importing.WebManagement.Webs webs = null;
+            Pelvera.Dockit.Importing.WebManagement.Webs webs = null;
 
             try
             {
@@ -269,7 +269,7 @@ namespace BdcFields
                 site = new SiteContext(HttpUtility.UrlDecode(url), credentials);
 
                 // Initialize the web reference
-                webs = new Pelvera.DocKIT.Importing.WebManagement.Webs();
+                webs = new Pelvera.Dockit.Importing.WebManagement.Webs();
 
                 // Assign absolute url
                 webs.Url = string.Concat(site.webUrl, ResourceStrings.bmi());
@@ -325,7 +325,7 @@ namespace BdcFields
             XmlElement collection = null;
 
             // Initialize webs management
-            Pelvera.DocKIT.Importing.WebManagement.Webs webs = null;
+            Pelvera.Dockit.Importing.WebManagement.Webs webs = null;
 
             try
             {
@@ -333,7 +333,7 @@ namespace BdcFields
                 subWebs = new List<SiteContext>();
 
                 // Initialize the web reference
-                webs = new Pelvera.DocKIT.Importing.WebManagement.Webs();
+                webs = new Pelvera.Dockit.Importing.WebManagement.Webs();
 
                 // Assign absolute url
                 webs.Url = string.Concat(webUrl, ResourceStrings.bmi());
@@ -386,7 +386,7 @@ namespace BdcFields
             XmlElement collection = null;
 
             // Initialize list management
-            Pelvera.DocKIT.Importing.ListManagement.Lists listService = null;
+            Pelvera.Dockit.Importing.ListManagement.Lists listService = null;
 
             try
             {
@@ -394,7 +394,7 @@ namespace BdcFields
                 lists = new List<LibraryInfo>();
 
                 // Initialize the web reference
-                listService = new Pelvera.DocKIT.Importing.ListManagement.Lists();
+                listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
 
                 // Assign absolute url
                 listService.Url = string.Concat(webUrl, ResourceStrings.arm());
@@ -497,7 +497,7 @@ namespace BdcFields
             Dictionary<string, string> columns = new Dictionary<string, string>();
 
             // Disposed in this function on exit
-            Pelvera.DocKIT.Importing.WebManagement.Webs webs = null;
+            Pelvera.Dockit.Importing.WebManagement.Webs webs = null;
 
             // Contain the column metadata
             XmlElement columnsElement = null;
@@ -515,7 +515,7 @@ namespace BdcFields
 
             try
             {
-                webs = new Pelvera.DocKIT.Importing.WebManagement.Webs();
+                webs = new Pelvera.Dockit.Importing.WebManagement.Webs();
 
                 // Assign absolute url
                 webs.Url = string.Concat(webUrl, ResourceStrings.bmi());
@@ -641,7 +641,7 @@ namespace BdcFields
         public void LoadUsers()
         {
             // Disposed in this function on exit
-            Pelvera.DocKIT.Importing.UserGroupManagement.UserGroup userGroup = null;
+            Pelvera.Dockit.Importing.UserGroupManagement.UserGroup userGroup = null;
             XmlNode response = null;
 
             // Contain the users element
@@ -658,7 +658,7 @@ namespace BdcFields
                     // or partly filled rather than holding the old list.
                     userTable.Rows.Clear();
 
-                    userGroup = new Pelvera.DocKIT.Importing.UserGroupManagement.UserGroup();
+                    userGroup = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();
 
                     // Assign absolute url
                     userGroup.Url = string.Concat(SiteUrl, ResourceStrings.ё());
@@ -717,7 +717,7 @@ namespace BdcFields
         public void LoadGroups()
         {
             // Disposed in this function on exit
-            Pelvera.DocKIT.Importing.UserGroupManagement.UserGroup userGroup = null;
+            Pelvera.Dockit.Importing.UserGroupManagement.UserGroup userGroup = null;
             XmlNode response = null;
 
             // Contain the groups element
@@ -734,7 +734,7 @@ namespace BdcFields
                     // table empty or partial.
                     groupTable.Rows.Clear();
 
-                    userGroup = new Pelvera.DocKIT.Importing.UserGroupManagement.UserGroup();
+                    userGroup = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();
 
                     // Assign absolute url
                     userGroup.Url = string.Concat(SiteUrl, ResourceStrings.ё());
@@ -954,7 +954,7 @@ namespace BdcFields
             return error;
         }
 
-        public Dictionary<string, Pelvera.DocKIT.Importing.DocKITListManagement12.SPGlobalAudience> Audiences
+        public Dictionary<string, Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience> Audiences
         {
             get { return audiences; }
         }
@@ -967,14 +967,14 @@ namespace BdcFields
         {
             if ((columnMapper != null) && (columnMapper.dbn == true))
             {
-                audiences = new Dictionary<string, Pelvera.DocKIT.Importing.DocKITListManagement12.SPGlobalAudience>();
+                audiences = new Dictionary<string, Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience>();
 
                 // Contain error message while loading the audiences
                 string error;
 
                 try
                 {
-                    foreach (Pelvera.DocKIT.Importing.DocKITListManagement12.SPGlobalAudience item in columnMapper.zy())
+                    foreach (Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience item in columnMapper.zy())
                     {
                         // Keys are lower-cased with the invariant culture to match the lookup in
                         // ResolveAudiences. Two names that differ only by case make Add throw;
@@ -1264,11 +1264,11 @@ namespace BdcFields
         internal bool CheckOut(string fileUrl)
         {
             // Disposed in this function on exit
-            Pelvera.DocKIT.Importing.ListManagement.Lists listService = null;
+            Pelvera.Dockit.Importing.ListManagement.Lists listService = null;
 
             try
             {
-                listService = new Pelvera.DocKIT.Importing.ListManagement.Lists();
+                listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
 
                 // Assign absolute url
                 listService.Url = string.Concat(webUrl, ResourceStrings.ғ());
@@ -1302,11 +1302,11 @@ namespace BdcFields
         internal bool UndoCheckOut(string fileUrl)
         {
             // Disposed in this function on exit
-            Pelvera.DocKIT.Importing.ListManagement.Lists listService = null;
+            Pelvera.Dockit.Importing.ListManagement.Lists listService = null;
 
             try
             {
-                listService = new Pelvera.DocKIT.Importing.ListManagement.Lists();
+                listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
 
                 // Assign absolute url
                 listService.Url = string.Concat(webUrl, ResourceStrings.ғ());
@@ -1334,14 +1334,14 @@ namespace BdcFields
             }
         }
 
-        internal bool CheckIn(string fileUrl, string comment, Pelvera.DocKIT.Importing.Remoting.CheckInType checkInType)
+        internal bool CheckIn(string fileUrl, string comment, Pelvera.Dockit.Importing.Remoting.CheckInType checkInType)
         {
             // Disposed in this function on exit
-            Pelvera.DocKIT.Importing.ListManagement.Lists listService = null;
+            Pelvera.Dockit.Importing.ListManagement.Lists listService = null;
 
             try
             {
-                listService = new Pelvera.DocKIT.Importing.ListManagement.Lists();
+                listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
 
                 // Assign absolute url
                 listService.Url = string.Concat(webUrl, ResourceStrings.ғ());
@@ -1376,7 +1376,7 @@ namespace BdcFields
         internal string ResolveUserId(string name)
         {
             // Disposed in this function on exit
-            Pelvera.DocKIT.Importing.PeopleManagement.People people = null;
+            Pelvera.Dockit.Importing.PeopleManagement.People people = null;
 
             // User identifier
             int userId = -1;
@@ -1384,7 +1384,7 @@ namespace BdcFields
             try
             {
                 // Initialize and configure web service instance
-                people = new Pelvera.DocKIT.Importing.PeopleManagement.People();
+                people = new Pelvera.Dockit.Importing.PeopleManagement.People();
 
                 // Assign absolute url
                 people.Url = string.Concat(webUrl, ResourceStrings.bkm());
@@ -1394,11 +1394,11 @@ namespace BdcFields
 
                 authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)people);
 
-                Pelvera.DocKIT.Importing.PeopleManagement.PrincipalInfo[] principals = people.ResolvePrincipals(new string[] { name }, Pelvera.DocKIT.Importing.PeopleManagement.SPPrincipalType.All, true);
+                Pelvera.Dockit.Importing.PeopleManagement.PrincipalInfo[] principals = people.ResolvePrincipals(new string[] { name }, Pelvera.Dockit.Importing.PeopleManagement.SPPrincipalType.All, true);
 
                 if (principals != null)
                 {
-                    foreach (Pelvera.DocKIT.Importing.PeopleManagement.PrincipalInfo item in principals)
+                    foreach (Pelvera.Dockit.Importing.PeopleManagement.PrincipalInfo item in principals)
                     {
                         if (item.IsResolved)
                         {

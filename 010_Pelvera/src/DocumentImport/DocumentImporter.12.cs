@@ -4,7 +4,7 @@ using Microsoft.SharePoint.Client;
 using System.Text;
 using System.Collections.Specialized;
 using BdcFields;
-using Pelvera.DocKIT.Importing.DocKITListManagement12;
+using Pelvera.Dockit.Importing.DocKITListManagement12;
 
 namespace DocumentImport
 {
@@ -693,12 +693,12 @@ namespace DocumentImport
                             // the local time is sent and marked Local.
                             if (FileCreatedUtc.CompareTo(DateTime.MinValue) == 0)
                             {
-                                details.CreatedKind = Pelvera.DocKIT.Importing.DocKITListManagement12.DateTimeKind.Local;
+                                details.CreatedKind = Pelvera.Dockit.Importing.DocKITListManagement12.DateTimeKind.Local;
                                 details.Created = FileCreated;
                             }
                             else
                             {
-                                details.CreatedKind = Pelvera.DocKIT.Importing.DocKITListManagement12.DateTimeKind.Utc;
+                                details.CreatedKind = Pelvera.Dockit.Importing.DocKITListManagement12.DateTimeKind.Utc;
                                 details.Created = FileCreatedUtc;
                             }
                         }
@@ -707,12 +707,12 @@ namespace DocumentImport
                             details.SystemDateUpdateType = details.SystemDateUpdateType | SPSystemDateUpdateType.UpdateLastModified;
                             if (FileModifiedUtc.CompareTo(DateTime.MinValue) == 0)
                             {
-                                details.ModifiedKind = Pelvera.DocKIT.Importing.DocKITListManagement12.DateTimeKind.Local;
+                                details.ModifiedKind = Pelvera.Dockit.Importing.DocKITListManagement12.DateTimeKind.Local;
                                 details.Modified = FileModified;
                             }
                             else
                             {
-                                details.ModifiedKind = Pelvera.DocKIT.Importing.DocKITListManagement12.DateTimeKind.Utc;
+                                details.ModifiedKind = Pelvera.Dockit.Importing.DocKITListManagement12.DateTimeKind.Utc;
                                 details.Modified = FileModifiedUtc;
                             }
                         }
@@ -813,12 +813,12 @@ namespace DocumentImport
                             details.SystemDateUpdateType = details.SystemDateUpdateType | SPSystemDateUpdateType.UpdateCreated;
                             if (FolderCreatedUtc.CompareTo(DateTime.MinValue) == 0)
                             {
-                                details.CreatedKind = Pelvera.DocKIT.Importing.DocKITListManagement12.DateTimeKind.Local;
+                                details.CreatedKind = Pelvera.Dockit.Importing.DocKITListManagement12.DateTimeKind.Local;
                                 details.Created = FolderCreated;
                             }
                             else
                             {
-                                details.CreatedKind = Pelvera.DocKIT.Importing.DocKITListManagement12.DateTimeKind.Utc;
+                                details.CreatedKind = Pelvera.Dockit.Importing.DocKITListManagement12.DateTimeKind.Utc;
                                 details.Created = FolderCreatedUtc;
                             }
                         }
@@ -827,12 +827,12 @@ namespace DocumentImport
                             details.SystemDateUpdateType = details.SystemDateUpdateType | SPSystemDateUpdateType.UpdateLastModified;
                             if (FolderModifiedUtc.CompareTo(DateTime.MinValue) == 0)
                             {
-                                details.ModifiedKind = Pelvera.DocKIT.Importing.DocKITListManagement12.DateTimeKind.Local;
+                                details.ModifiedKind = Pelvera.Dockit.Importing.DocKITListManagement12.DateTimeKind.Local;
                                 details.Modified = FolderModified;
                             }
                             else
                             {
-                                details.ModifiedKind = Pelvera.DocKIT.Importing.DocKITListManagement12.DateTimeKind.Utc;
+                                details.ModifiedKind = Pelvera.Dockit.Importing.DocKITListManagement12.DateTimeKind.Utc;
                                 details.Modified = FolderModifiedUtc;
                             }
                         }

@@ -5,7 +5,7 @@ using System.Text;
 using System.Data;
 using System.IO;
 using System.Xml;
-using Pelvera.DocKIT.Importing.UserGroupManagement;
+using Pelvera.Dockit.Importing.UserGroupManagement;
 using Microsoft.SharePoint.Client;
 using Pelvera.DocKIT.Controls;
 using ResourceStrings = Resources.ResourceStrings;

@@ -1,8 +1,8 @@
 using System.IO;
 using Pelvera.DocKIT;
-using Pelvera.DocKIT.Importing;
-using Pelvera.DocKIT.Importing.ProcessManagement;
-using Pelvera.DocKIT.Importing.Model;
+using Pelvera.Dockit.Importing;
+using Pelvera.Dockit.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.Model;
 
 namespace DocumentImport
 {

@@ -9,7 +9,7 @@ using System.Data;
 using System.Globalization;
 using System.IO;
 using System.Web;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 
 namespace DocumentImport
 {

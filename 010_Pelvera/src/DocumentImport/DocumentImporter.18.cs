@@ -6,8 +6,8 @@ using Evaluation;
 using Logging;
 using Resources;
 using Pelvera.DocKIT;
-using Pelvera.DocKIT.Importing.Model;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.Model;
+using Pelvera.Dockit.Importing.ProcessManagement;
 #endregion
 
 namespace DocumentImport

@@ -5,7 +5,7 @@ using System.Data.OleDb;
 using System.IO;
 using System.Runtime.InteropServices;
 using Logging;
-using DocKITListManagement = Pelvera.DocKIT.Importing.DocKITListManagement12;
+using DocKITListManagement = Pelvera.Dockit.Importing.DocKITListManagement12;
 using ImportTaskParam = Resources.ImportTaskParam;
 using ResourceStrings = Resources.ResourceStrings;
 namespace DocumentImport

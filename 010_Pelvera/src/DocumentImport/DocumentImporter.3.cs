@@ -8,8 +8,8 @@ using BdcFields;
 using Evaluation;
 using Logging;
 using Pelvera.DocKIT.Controls;
-using Pelvera.DocKIT.Importing;
-using Pelvera.DocKIT.Importing.Model;
+using Pelvera.Dockit.Importing;
+using Pelvera.Dockit.Importing.Model;
 using Strings = Resources.ResourceStrings;
 #endregion
 

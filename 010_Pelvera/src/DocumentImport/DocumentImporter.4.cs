@@ -35,7 +35,7 @@ namespace DocumentImport
 			this.text4 = "";
 			this.itemValue = null;
 			// A reset item starts as Pending for content approval.
-			this.approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+			this.approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 			this.text5 = "";
 			this.text6 = "";
 		}

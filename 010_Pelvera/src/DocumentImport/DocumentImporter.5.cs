@@ -105,7 +105,7 @@ namespace DocumentImport
                 {
                     case Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending:
                         approvalError = "";
-                        approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+                        approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
                         approvalComment = "";
                         break;
                     // When there is no row, approvalError stays empty and the status is left

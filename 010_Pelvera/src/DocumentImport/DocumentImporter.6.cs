@@ -811,9 +811,9 @@ namespace DocumentImport
                 // non-None approval option are all present.
                 if ((this.gl != null) && this.gl.dbn && AppConfig.qCZj4Z && (ImportSettings.MetadataSettings.FileContentApprovalStatus != Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None))
                 {
-                    Pelvera.DocKIT.Importing.DocKITListManagement12.SPMetadataUpdateDetails VersionUpdateDetails = new Pelvera.DocKIT.Importing.DocKITListManagement12.SPMetadataUpdateDetails();
-                    VersionUpdateDetails.UpdateType = Pelvera.DocKIT.Importing.DocKITListManagement12.SPMetadataUpdateType.UpdateApprovalStatus;
-                    VersionUpdateDetails.ApprovalStatusType = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+                    Pelvera.Dockit.Importing.DocKITListManagement12.SPMetadataUpdateDetails VersionUpdateDetails = new Pelvera.Dockit.Importing.DocKITListManagement12.SPMetadataUpdateDetails();
+                    VersionUpdateDetails.UpdateType = Pelvera.Dockit.Importing.DocKITListManagement12.SPMetadataUpdateType.UpdateApprovalStatus;
+                    VersionUpdateDetails.ApprovalStatusType = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
                     VersionUpdateDetails.Comment = this.dv;
                     this.gl.uc8pi(SourceFileData.FullUrl, VersionUpdateDetails);
                 }

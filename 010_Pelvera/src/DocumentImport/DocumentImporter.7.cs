@@ -125,7 +125,7 @@ namespace DocumentImport
                                 {
                                     // The template receives LastResult as argument 0 and the
                                     // content type display name as argument 1.
-                                    builder.AppendFormat(Pelvera.DocKIT.Importing.Properties.Resources.ResourceManager.GetString(ResourceStrings.LinkFileTemplateKey()), document.LastResult, currentContentType.DisplayName);
+                                    builder.AppendFormat(Pelvera.Dockit.Importing.Properties.Resources.ResourceManager.GetString(ResourceStrings.LinkFileTemplateKey()), document.LastResult, currentContentType.DisplayName);
                                     using (MemoryStream ms = new MemoryStream())
                                     {
                                         using (StreamWriter sw = new StreamWriter(ms))

@@ -9,7 +9,7 @@ namespace DocumentImport
     using Logging;
     using Resources;
     using Pelvera.DocKIT;
-    using Pelvera.DocKIT.Importing.ProcessManagement;
+    using Pelvera.Dockit.Importing.ProcessManagement;
 
     public partial class DocumentImporter : ExportTaskBase, IExportJob, IExportTarget, Evaluation.IJobCancellation
     {

@@ -8,7 +8,7 @@ using Pelvera.DocKIT.Controls;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Logging;
 using __n9571a7e38acef1757c493517;
-using sl = Pelvera.DocKIT.Importing.DocKITListManagement12;
+using sl = Pelvera.Dockit.Importing.DocKITListManagement12;
 
 namespace DocumentImport
 {

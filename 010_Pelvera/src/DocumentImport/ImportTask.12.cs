@@ -1,8 +1,8 @@
 namespace DocumentImport
 {
 	using Resources;
-	using Pelvera.DocKIT.Importing.ProcessManagement;
-	using Pelvera.DocKIT.Importing.UserGroupManagement;
+	using Pelvera.Dockit.Importing.ProcessManagement;
+	using Pelvera.Dockit.Importing.UserGroupManagement;
 	using Pelvera.SharePoint.Remoting.RequestManagement;
 	using Pelvera.Windows.Application.Logging;
 	using __n9571a7e38acef1757c493517;

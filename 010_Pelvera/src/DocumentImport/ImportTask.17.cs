@@ -10,7 +10,7 @@ using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Usage;
 using Pelvera.Windows.Application.Data;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using TaskModels;
 using SourceModels;
 using Messages = Resources.Messages;

@@ -6,7 +6,7 @@ using System.IO;
 using System.Security;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Data;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using App.IO;
 using Resources;
 

@@ -5,8 +5,8 @@ using Pelvera.SharePoint.Remoting;
 using Pelvera.DocKIT.Controls;
 using TaskModels;
 
-using TermDetails = Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails;
-using SPContentApprovalStatusType = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType;
+using TermDetails = Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails;
+using SPContentApprovalStatusType = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType;
 
 namespace DocumentImport
 {

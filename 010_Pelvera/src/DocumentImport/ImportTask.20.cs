@@ -5,7 +5,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.Windows.Application.Usage;
 
 namespace DocumentImport

@@ -5,8 +5,8 @@ using App.Models;
 using ExportContracts;
 using Pelvera.DocKIT;
 using Pelvera.DocKIT.Controls;
-using Pelvera.DocKIT.Importing.Model;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.Model;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.Windows.Application.Logging;
 using Messages = Resources.Messages;
 

@@ -21,7 +21,7 @@ namespace DocumentImport
               bool useTemplate = false;
               bool forceCreate = false;
               string assignmentResult = string.Empty;
-              Pelvera.DocKIT.Importing.ProcessManagement.UIUpdateState updateState = Pelvera.DocKIT.Importing.ProcessManagement.UIUpdateState.Migration;
+              Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState updateState = Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration;
               string errorText = string.Empty;
               string contentTypeId = string.Empty;
               string sourcePath = string.Empty;
@@ -94,7 +94,7 @@ namespace DocumentImport
                             RecordMissingItem(itemId, parentSet.__na125081a0ea7a5c88b26f709(), isRetry);
                             WriteMainEntry(record);
                         }
-                        ReportProgress(Resources.Messages.bpx(), itemId, Pelvera.DocKIT.Importing.ProcessManagement.UIUpdateState.Migration);
+                        ReportProgress(Resources.Messages.bpx(), itemId, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
                         return true;
                     }
                     ColumnDefinition contentType = null;
@@ -104,7 +104,7 @@ namespace DocumentImport
                         // approval status, 3 created, 4 modified, 5 created by, 6 modified by.
                         // Changing that order in ProcessCheckIn breaks every cast below.
                         contentType = (ColumnDefinition)outcome.dmv[0].wcGBFZ;
-                        Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = (Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType)outcome.dmv[1].wcGBFZ;
+                        Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = (Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType)outcome.dmv[1].wcGBFZ;
                         // Index 2 is only converted to a string and discarded; it still throws if
                         // that slot holds null.
                         outcome.dmv[2].wcGBFZ.ToString();
@@ -587,12 +587,12 @@ namespace DocumentImport
             }
             if(IncludeHeaders)
             {
-                ReportProgress(Resources.Messages.bpx(), context.dne, Pelvera.DocKIT.Importing.ProcessManagement.UIUpdateState.Migration);
+                ReportProgress(Resources.Messages.bpx(), context.dne, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
 
             }
             else
             {
-                ReportProgress(Resources.Messages.bpy(), 0, Pelvera.DocKIT.Importing.ProcessManagement.UIUpdateState.Migration);
+                ReportProgress(Resources.Messages.bpy(), 0, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
             }
             // Both the file item and its parent are disposed on every path except an exception
             // thrown from the catch block.
@@ -655,7 +655,7 @@ namespace DocumentImport
                             {
                                 record.dmq = Resources.Messages.bpp();
                             }
-                            UpdateTaskLibraryActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, resultSet.__na125081a0ea7a5c88b26f709(), InputPath);
+                            UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, resultSet.__na125081a0ea7a5c88b26f709(), InputPath);
                             WriteMainEntry(record);
                             ScanFolderWithFilter(e.dnx, resultSet.__na125081a0ea7a5c88b26f709(), "", folderSource.__na125081a0ea7a5c88b26f709(), "");
                             return;

@@ -5,7 +5,7 @@ using System.IO;
 using System.Linq;
 using System.Text.RegularExpressions;
 using NroIQZ;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;
 using Pelvera.Windows.Application.Usage;

@@ -8,8 +8,8 @@ using System.Xml;
 using App.Models;
 using Pelvera.DocKIT;
 using Pelvera.DocKIT.Controls;
-using Pelvera.DocKIT.Importing.Model;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.Model;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;
 

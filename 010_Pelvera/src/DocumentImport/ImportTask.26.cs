@@ -1,6 +1,6 @@
 using System;
 using Pelvera.Windows.Application.Logging;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using App.IO;
 using Resources;
 using p = Pelvera.Windows.Application.Text.StringFormat;

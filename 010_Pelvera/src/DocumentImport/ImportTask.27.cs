@@ -11,8 +11,8 @@ using System.Web.Services.Protocols;
 using System.Xml;
 
 using App.IO;
-using Pelvera.DocKIT.Importing.ListManagement;
-using Pelvera.DocKIT.Importing.Model;
+using Pelvera.Dockit.Importing.ListManagement;
+using Pelvera.Dockit.Importing.Model;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;
 

@@ -9,7 +9,7 @@ using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.WebParts;
 
 using Pelvera.DocKIT.Controls;
-using Pelvera.DocKIT.Importing.DocKITListManagement12;
+using Pelvera.Dockit.Importing.DocKITListManagement12;
 
 using Pelvera.Windows.Application;
 
@@ -255,7 +255,7 @@ System.Collections.Generic.Dictionary<string, object> itemProperties = null;
 string itemPath = string.Empty;
 // Pending is the result whenever no branch sets a status, including when the settings are missing
 // or an exception is caught.
-Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 try
 {
 result = new MetadataResult();
@@ -274,7 +274,7 @@ switch (MigrationSettings.MetadataSettings.FolderContentApprovalStatus)
 {
 case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.None:
 errorMessage = string.Empty;
-approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 break;
 case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Column:
 if (itemProperties != null && itemProperties.Count > 0)
@@ -327,7 +327,7 @@ default:
 errorMessage = string.Empty;
 // Any option outside the named cases is cast straight to the approval status type, so the numeric
 // values of the two enums are expected to line up.
-approvalStatus = (Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType)MigrationSettings.MetadataSettings.FolderContentApprovalStatus;
+approvalStatus = (Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType)MigrationSettings.MetadataSettings.FolderContentApprovalStatus;
 break;
 }
 if (!string.IsNullOrEmpty(errorMessage))

@@ -10,7 +10,7 @@ namespace DocumentImport
     using System.Text;
     using TaskModels;
     using Pelvera.DocKIT.Controls;
-    using Pelvera.DocKIT.Importing.DocKITListManagement12;
+    using Pelvera.Dockit.Importing.DocKITListManagement12;
     using Pelvera.SharePoint.Remoting.RequestManagement;
     using Pelvera.Windows.Application.Logging;
 

@@ -5,7 +5,7 @@ using System.IO;
 using System.Text;
 using Pelvera.DocKIT;
 using Pelvera.DocKIT.Controls;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Logging;
@@ -105,7 +105,7 @@ namespace DocumentImport
                                 StringBuilder linkContent = new StringBuilder();
                                 // The resource string is a format pattern. Argument {0} is the
                                 // target URL and {1} is the column's display name.
-                                linkContent.AppendFormat(Pelvera.DocKIT.Importing.Properties.Resources.ResourceManager.GetString(Messages.и()), listWebService.GetTargetUrl(), metadata.DisplayName);
+                                linkContent.AppendFormat(Pelvera.Dockit.Importing.Properties.Resources.ResourceManager.GetString(Messages.и()), listWebService.GetTargetUrl(), metadata.DisplayName);
                                 using (MemoryStream linkStream = new MemoryStream())
                                 using (StreamWriter linkWriter = new StreamWriter(linkStream))
                                 {
@@ -193,7 +193,7 @@ namespace DocumentImport
                                 // These casts assume the fixed slot layout of ObjectCollection. A
                                 // wrong type throws InvalidCastException, which ends in error -74
                                 // before any upload.
-                                Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType fileContentApprovalStatus = (Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType)obj.ObjectCollection[1].Object1;
+                                Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType fileContentApprovalStatus = (Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType)obj.ObjectCollection[1].Object1;
                                 string checkInComment = obj.ObjectCollection[2].Object1.ToString();
                                 DateTime fileCreatedDate = (DateTime)obj.ObjectCollection[3].Object1;
                                 // Object2 of slots 3 and 4 holds the .NET date. When it equals

@@ -8,8 +8,8 @@ using System.Web.Services.Protocols;
 using System.Windows.Forms;
 using System.Xml.Serialization;
 using Pelvera.DocKIT;
-using Pelvera.DocKIT.Importing.ProcessManagement;
-using Pelvera.DocKIT.Importing.BdcResolveManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.BdcResolveManagement;
 using Pelvera.Windows.Application;
 using Pelvera.Windows.Application.Text;
 using Pelvera.Windows.Application.Logging;
@@ -23,7 +23,7 @@ using ExportContracts;
 using ImportItems;
 using Resources;
 
-using SPGlobalAudience = Pelvera.DocKIT.Importing.DocKITListManagement12.SPGlobalAudience;
+using SPGlobalAudience = Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience;
 
 
 namespace DocumentImport

@@ -16,8 +16,8 @@ namespace DocumentImport
 	using System.Windows.Forms;
 	using System.Xml.XPath;
 	
-	using Pelvera.DocKIT.Importing;
-	using Pelvera.DocKIT.Importing.ProcessManagement;
+	using Pelvera.Dockit.Importing;
+	using Pelvera.Dockit.Importing.ProcessManagement;
 	using Pelvera.Windows.Application;
 	using Pelvera.Windows.Application.Logging;
 	using Pelvera.SharePoint.Remoting;

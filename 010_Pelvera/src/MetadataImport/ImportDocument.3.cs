@@ -5,7 +5,7 @@ using System.Data;
 using System.IO;
 using DocumentImport;
 using Evaluation;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 
 namespace MetadataImport
 {

@@ -6,7 +6,7 @@ using System.IO;
 using System.Web;
 using DocumentImport;
 using Evaluation;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 
 namespace MetadataImport
 {

@@ -6,7 +6,7 @@ using Microsoft.SharePoint.Client;
 using System.Linq.Expressions;
 using System.Security.AccessControl;
 using System.Linq;
-using Pelvera.DocKIT.Importing.UserGroupManagement;
+using Pelvera.Dockit.Importing.UserGroupManagement;
 using Pelvera.DocKIT.Controls;
 using Pelvera.Windows.Application.Logging;
 using Export.Data;
@@ -758,7 +758,7 @@ namespace App.Importing
                 GroupCollectionElement = null;
                 if (objDestinationLibrary != null)
                 {
-                    objUserGroup = new Pelvera.DocKIT.Importing.UserGroupManagement.UserGroup();
+                    objUserGroup = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();
                     objUserGroup.Url = objDestinationLibrary.SharePointSite().GetUrl()
                        + ImportMessages.UserGroupServicePath();
                     objUserGroup.Credentials = objDestinationLibrary.SharePointSite().RequestManager.GetNetworkCredentials();

@@ -8,7 +8,7 @@ using System.Text.RegularExpressions;
 
 using Pelvera.Windows.Application.Logging;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using CallbackContracts;
 using ContentModel;
 using Export.Data;

@@ -14,7 +14,7 @@ namespace App.Importing
     using System.Web;
     using System.Windows.Forms;
     using System.Windows.Forms.VisualStyles;
-    using Pelvera.DocKIT.Importing.ProcessManagement;
+    using Pelvera.Dockit.Importing.ProcessManagement;
     using Pelvera.SharePoint.Remoting;
     using Pelvera.Windows.Application.Data;
     using Pelvera.Windows.Application.Logging;

@@ -13,7 +13,7 @@ using Contracts;
 using App.Importing.Contracts;
 using Export.Data;
 
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 namespace App.Importing
 {
  public partial class DocumentExporter : EncryptedRequestBase, IDocumentSource, IImportStatus, IFolderImporter

@@ -5,8 +5,8 @@ using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;
 using Pelvera.Windows.Parser.Web;
 using Pelvera.DocKIT;
-using Pelvera.DocKIT.Importing.Model;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.Model;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.DocKIT.Controls;
 using System.Net;
 using Contracts;
@@ -183,7 +183,7 @@ namespace App.Importing
                     // When the columns use a mapping template, that template's folder is copied
                     // from application data into the log folder so the run's log keeps the mapping
                     // it used.
-                    if (ing.ColumsConfig.ColumnMappingOptions == Pelvera.DocKIT.Importing.Model.ColumnMappingOptions.UseMappingTemplate)
+                    if (ing.ColumsConfig.ColumnMappingOptions == Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseMappingTemplate)
                     {
                         if (!string.IsNullOrEmpty(ing.ColumsConfig.MappingTemplateName))
                         {
@@ -406,7 +406,7 @@ namespace App.Importing
                        }
                        if (ing.ColumsConfig != null)
                        {
-                           if (ing.ColumsConfig.ColumnMappingOptions == Pelvera.DocKIT.Importing.Model.ColumnMappingOptions.UseMappingTemplate)
+                           if (ing.ColumsConfig.ColumnMappingOptions == Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseMappingTemplate)
                            {
                                // The mapping settings are loaded only for UseMappingTemplate.
                                // Under any other option _mappingSettings is left unchanged.

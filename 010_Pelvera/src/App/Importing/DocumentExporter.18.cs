@@ -10,7 +10,7 @@ using Export.Data;
 using ContentCache;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Logging;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 
 namespace App.Importing
 {

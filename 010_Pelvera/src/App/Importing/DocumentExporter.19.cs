@@ -11,7 +11,7 @@ using ImportModel;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 
 namespace App.Importing
 {

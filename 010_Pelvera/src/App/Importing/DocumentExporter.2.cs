@@ -8,18 +8,18 @@ namespace App.Importing
     using System.Linq;
     using System.Xml;
     using System.Web;
-    using Pelvera.DocKIT.Importing;
+    using Pelvera.Dockit.Importing;
     using Pelvera.Windows.Application.Text;
     using Pelvera.Windows.Application.Logging;
-    using Pelvera.DocKIT.Importing.Model;
-    using Pelvera.DocKIT.Importing.ProcessManagement;
+    using Pelvera.Dockit.Importing.Model;
+    using Pelvera.Dockit.Importing.ProcessManagement;
     using System.Text;
     using System.IO.Compression;
     using Microsoft.Win32;
     using System.Collections.Generic;
     using System.Collections.Specialized;
     using System.Net;
-    using Pelvera.DocKIT.Importing.DocKITListManagement12;
+    using Pelvera.Dockit.Importing.DocKITListManagement12;
     using Export.Data;
 
     #endregion << Using >>
@@ -411,7 +411,7 @@ namespace App.Importing
         /// <remarks></remarks>
         private void UpdateListFillInFields(MappingSet rowInfo, ICredentials netCred)
         {
-            Pelvera.DocKIT.Importing.ListManagement.Lists _listService = null;
+            Pelvera.Dockit.Importing.ListManagement.Lists _listService = null;
             XmlDocument _xmlDocument = null;
             XmlNode _folderNode = null;
             MappingSet _row = null;
@@ -421,7 +421,7 @@ namespace App.Importing
                 // Nothing is sent when there is no mapping or it has no metadata fields.
                 if (rowInfo != null && rowInfo.MetaDataColl.Keys.Count > 0)
                 {
-                    _listService = new Pelvera.DocKIT.Importing.ListManagement.Lists();
+                    _listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
                     _listService.Url = _row.CurrentGlobalSetting.GetServiceUrl().GetSiteUrl() + ImportMessages.ListServiceUrl();
                     _listService.Credentials = netCred;
                     _row.CurrentGlobalSetting.GetServiceUrl().RequestManager.ConfigureRequest(_listService, _row.CurrentGlobalSetting.GetServiceUrl().GetSiteUrl());
@@ -434,8 +434,8 @@ namespace App.Importing
                         // Values are added either when the settings always add new values, or when
                         // the settings use the SharePoint default and the field allows multiple
                         // values.
-                        if (_importSettings.FileOperations.FillInField == Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues
-                            || ((_importSettings.FileOperations.FillInField == Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault)
+                        if (_importSettings.FileOperations.FillInField == Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues
+                            || ((_importSettings.FileOperations.FillInField == Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault)
                             && (itemFiled.IsAllowMultipleValuesExists())))
                         {
                             StringCollection existingFieldValues = _row.MetaDataColl[itemFiled];
@@ -1016,7 +1016,7 @@ namespace App.Importing
         /// <summary>
         /// Gets the global audiences keyed by their lower case name.
         /// </summary>
-        public Dictionary<string, Pelvera.DocKIT.Importing.DocKITListManagement12.SPGlobalAudience> AudienceLookup
+        public Dictionary<string, Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience> AudienceLookup
         {
             get { return _spGlobalAudienceList; }
         }
@@ -1039,7 +1039,7 @@ namespace App.Importing
             // the previous dictionary is kept.
             if (_migrationOptions != null && _migrationOptions.IgnoreInvalidValuesForLokupColumns)
             {
-                _spGlobalAudienceList = new Dictionary<string, Pelvera.DocKIT.Importing.DocKITListManagement12.SPGlobalAudience>();
+                _spGlobalAudienceList = new Dictionary<string, Pelvera.Dockit.Importing.DocKITListManagement12.SPGlobalAudience>();
                 SPGlobalAudience[] spGloabAudiences;
                 string fileDirectory;
                 try

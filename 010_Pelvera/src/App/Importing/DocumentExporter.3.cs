@@ -6,8 +6,8 @@ using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.Windows.Application.Text;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using Pelvera.DocKIT.Importing.DocKITListManagement14;
-using Pelvera.DocKIT.Importing.BdcResolveManagement;
+using Pelvera.Dockit.Importing.DocKITListManagement14;
+using Pelvera.Dockit.Importing.BdcResolveManagement;
 using TaskPreparation;
 using Export.Data;
 

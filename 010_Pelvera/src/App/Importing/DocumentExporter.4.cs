@@ -7,8 +7,8 @@ namespace App.Importing
     using Pelvera.DocKIT.Controls;
     using Pelvera.Windows.Application.Logging;
     using ImportFileMetadata = __n9571a7e38acef1757c493517.__n0767a9efde960dde83b429fe;
-    using SPContentApprovalStatusType = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType;
-    using TermDetails = Pelvera.DocKIT.Importing.DocKITListManagement14.TermDetails;
+    using SPContentApprovalStatusType = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType;
+    using TermDetails = Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails;
 
     public partial class DocumentExporter : EncryptedRequestBase, IDocumentSource, Contracts.IImportStatus, IFolderImporter
     {

@@ -3,9 +3,9 @@ using System.Collections.Generic;
 using System.Globalization;
 using Export.Data;
 using Pelvera.DocKIT.Controls;
-using Pelvera.DocKIT.Importing.DocKITListManagement12;
+using Pelvera.Dockit.Importing.DocKITListManagement12;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 
 namespace App.Importing
 {

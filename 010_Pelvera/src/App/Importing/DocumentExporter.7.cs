@@ -627,14 +627,14 @@ namespace App.Importing
 			return result;
 		}
 
-		private Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType ParseApprovalStatus(ContentModel.FileIdentity identity, string statusText, bool ignoreDraft, out string message)
+		private Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType ParseApprovalStatus(ContentModel.FileIdentity identity, string statusText, bool ignoreDraft, out string message)
 		{
 			bool skipDraft = false;
 			ContentModel.FileIdentity currentIdentity = null;
 			string status = string.Empty;
 			// Defaults to Pending, so a blank or unrecognised status with no draft flag still
 			// yields Pending.
-			Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+			Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 			message = string.Empty;
 			try
 			{
@@ -647,30 +647,30 @@ namespace App.Importing
 				{
 					if (currentIdentity.__n1c5b1d8e326d96069b1abf1a())
 					{
-						approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Draft;
+						approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Draft;
 					}
 				}
 				// The explicit status text is checked after the draft check and overrides it, so a
 				// draft item whose text matches Approved ends as Approved, not Draft.
 				if (String.Compare(ImportMessages.cfe(), status.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 				{
-					approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Approved;
+					approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Approved;
 				}
 				else if (String.Compare(ImportMessages.cff(), status.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 				{
-					approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Denied;
+					approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Denied;
 				}
 				else if (String.Compare(ImportMessages.cfg(), status.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 				{
-					approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
+					approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 				}
 				else if (String.Compare(ImportMessages.cfh(), status.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 				{
-					approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Draft;
+					approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Draft;
 				}
 				else if (String.Compare(ImportMessages.cfi(), status.Trim(), true, System.Globalization.CultureInfo.InvariantCulture) == 0)
 				{
-					approvalStatus = Pelvera.DocKIT.Importing.DocKITListManagement12.SPContentApprovalStatusType.Scheduled;
+					approvalStatus = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Scheduled;
 				}
 				else
 				{

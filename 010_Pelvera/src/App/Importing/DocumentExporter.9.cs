@@ -7,7 +7,7 @@ using App.Importing.CallbackContracts;
 using ContentModel;
 using Export.Data;
 using Pelvera.DocKIT;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;
@@ -93,7 +93,7 @@ namespace App.Importing {
                                 // For archive copies, the file content is not uploaded. A resource
                                 // template filled with the expiration date and folder path is
                                 // uploaded in its place.
-                                xmlDocumentBuilder.AppendFormat(Pelvera.DocKIT.Importing.Properties.Resources.ResourceManager.GetString(ImportMessages.DocumentTemplate()), document.GetArchiveExpirationDate(), destinationFolderResult.FullPath);
+                                xmlDocumentBuilder.AppendFormat(Pelvera.Dockit.Importing.Properties.Resources.ResourceManager.GetString(ImportMessages.DocumentTemplate()), document.GetArchiveExpirationDate(), destinationFolderResult.FullPath);
                                 using (MemoryStream destinationStream = new MemoryStream()) {
                                     using (StreamWriter streamWriter = new StreamWriter(destinationStream)) {
                                         streamWriter.Write(xmlDocumentBuilder.ToString());

@@ -13,8 +13,8 @@ namespace App.Importing
 {
     using Pelvera.Windows.Application.Text;
     using Pelvera.DocKIT.Controls;
-    using Pelvera.DocKIT.Importing.Model;
-    using Pelvera.DocKIT.Importing.ProcessManagement;
+    using Pelvera.Dockit.Importing.Model;
+    using Pelvera.Dockit.Importing.ProcessManagement;
 
     public partial class DocumentExporter : EncryptedRequestBase, IDocumentSource, Contracts.IImportStatus, IFolderImporter
     {

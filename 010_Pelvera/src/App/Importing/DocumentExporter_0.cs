@@ -11,7 +11,7 @@ using Pelvera.Windows.Application;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Usage;
 using Pelvera.SharePoint.Remoting;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 namespace App.Importing
 {
 	public partial class DocumentExporter : EncryptedRequestBase, IDocumentSource, __nd696e69bc17857f94b8e2375.IImportStatus, IFolderImporter
@@ -86,7 +86,7 @@ namespace App.Importing
 							CountFailedItem(folderLibIDAsFlId, spIdentity.__na125081a0ea7a5c88b26f709(), isCompleted);
 							WriteEntryLine(logInfo);
 						}
-						ReportProgress(Export.Data.ImportMessages.bpa(), folderLibIDAsFlId, Pelvera.DocKIT.Importing.ProcessManagement.UIUpdateState.Migration);
+						ReportProgress(Export.Data.ImportMessages.bpa(), folderLibIDAsFlId, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
 						return true;
 					}
 					try
@@ -495,11 +495,11 @@ namespace App.Importing
 			}
 			if (Iok3gZ)
 			{
-				ReportProgress(Export.Data.ImportMessages.bpa(), spCtxObject.Count, Pelvera.DocKIT.Importing.ProcessManagement.UIUpdateState.Migration);
+				ReportProgress(Export.Data.ImportMessages.bpa(), spCtxObject.Count, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
 			}
 			else
 			{
-				ReportProgress(Export.Data.ImportMessages.bpb(), 0, Pelvera.DocKIT.Importing.ProcessManagement.UIUpdateState.Migration);
+				ReportProgress(Export.Data.ImportMessages.bpb(), 0, Pelvera.Dockit.Importing.ProcessManagement.UIUpdateState.Migration);
 			}
 			if (webObj != null)
 			{
@@ -553,7 +553,7 @@ namespace App.Importing
 							errorLog.Category = "";
 							errorLog.Priority = 0;
 							errorLog.Tag = Export.Data.ImportMessages.boq();
-							UpdateTaskLibraryActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.__na125081a0ea7a5c88b26f709(), ex);
+							UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.__na125081a0ea7a5c88b26f709(), ex);
 							WriteEntryLine(errorLog);
 							ProcessFolderItem(query.MaxItems, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
 							return;
@@ -822,7 +822,7 @@ namespace App.Importing
 						errorLog.Priority = -702;
 						errorLog.Category = Export.Data.ImportMessages.bom();
 						errorLog.Tag = Export.Data.ImportMessages.bon();
-						UpdateTaskLibraryActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.__na125081a0ea7a5c88b26f709(), ex);
+						UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryFailedLocation, identity.__na125081a0ea7a5c88b26f709(), ex);
 						WriteEntryLine(errorLog);
 						ProcessFolderItem(count, identity.__na125081a0ea7a5c88b26f709(), "", lstObj.__na125081a0ea7a5c88b26f709(), "");
 						lstObj.Dispose();

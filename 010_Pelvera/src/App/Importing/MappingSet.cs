@@ -135,7 +135,7 @@ namespace App.Importing
                         if (
                             aet
                                 .MetadataImportOption !=
-                            Pelvera.DocKIT.Importing.Model.MetadataOptions
+                            Pelvera.Dockit.Importing.Model.MetadataOptions
                                 .ImportSelected
                         )
                         {
@@ -309,7 +309,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -345,7 +345,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -483,7 +483,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -516,7 +516,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -602,7 +602,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -635,7 +635,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -735,7 +735,7 @@ namespace App.Importing
                                             luoRLZ
                                             .UpdateTaskLibraryActivity
                                             (
-                                                Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                 identity
                                                     .__na125081a0ea7a5c88b26f709(),
                                                 ImportMessages
@@ -768,7 +768,7 @@ namespace App.Importing
                                             luoRLZ
                                             .UpdateTaskLibraryActivity
                                             (
-                                                Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                 identity
                                                     .__na125081a0ea7a5c88b26f709(),
                                                 ImportMessages
@@ -819,7 +819,7 @@ namespace App.Importing
                             if (
                                 aet
                                     .MetadataImportOption ==
-                                Pelvera.DocKIT.Importing.Model.MetadataOptions
+                                Pelvera.Dockit.Importing.Model.MetadataOptions
                                     .ImportSelected
                             )
                             {
@@ -1134,7 +1134,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -1167,7 +1167,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -1461,7 +1461,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -1494,7 +1494,7 @@ namespace App.Importing
                                                 luoRLZ
                                                 .UpdateTaskLibraryActivity
                                                 (
-                                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
+                                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead,
                                                     identity
                                                         .__na125081a0ea7a5c88b26f709(),
                                                     ImportMessages
@@ -1560,7 +1560,7 @@ namespace App.Importing
                                 luoRLZ
                                 .UpdateTaskLibraryActivity
                                 (
-                                    Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead,
+                                    Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead,
                                     identity
                                         .__na125081a0ea7a5c88b26f709(),
                                     ImportMessages
@@ -1571,9 +1571,9 @@ namespace App.Importing
                 }
                 else
                 {
-                    ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
 
-                    ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                    ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
                 }
             }
             catch (Exception ex)
@@ -1584,9 +1584,9 @@ namespace App.Importing
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.aun(), ImportMessages.aun(), ex.Message);
 
 
-                ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryColumnsRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
 
-                ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
+                ProcessManager.luoRLZ.UpdateTaskLibraryActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskLibraryActivityType.LibraryContentTypeRead, identity.__na125081a0ea7a5c88b26f709(), ImportMessages.awn());
 
 
                 throw;

@@ -13,7 +13,7 @@ using Export.Data;
 using __n9571a7e38acef1757c493517;
 using Pelvera.DocKIT;
 using Pelvera.DocKIT.Controls;
-using Pelvera.DocKIT.Importing.DocKITListManagement12;
+using Pelvera.Dockit.Importing.DocKITListManagement12;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
 namespace App.Importing

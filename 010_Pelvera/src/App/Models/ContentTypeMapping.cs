@@ -70,18 +70,18 @@ internal ContentTypeMapping() {
     // FallbackUserIdQueryType. Both default to BySharePointID.
     schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyb(),typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType),"",System.Data.MappingType.Attribute));
     schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cya(),typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType),"",System.Data.MappingType.Attribute));
-    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyd(),typeof(Pelvera.DocKIT.Importing.Model.FailSafeActionType),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyd(),typeof(Pelvera.Dockit.Importing.Model.FailSafeActionType),"",System.Data.MappingType.Attribute));
     schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cyc(),typeof(string),"",System.Data.MappingType.Attribute));
     // These two columns use Element mapping. When the table is written as XML, they become child
     // elements, while every other visible column becomes an attribute.
     schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxz(),typeof(string),"",System.Data.MappingType.Element));
     schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxy(),typeof(string),"",System.Data.MappingType.Element));
-    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxx(),typeof(Pelvera.DocKIT.Importing.Model.MetadataOptions),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxx(),typeof(Pelvera.Dockit.Importing.Model.MetadataOptions),"",System.Data.MappingType.Attribute));
     schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxw(),typeof(string),"",System.Data.MappingType.Attribute));
     schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxv(),typeof(string),"",System.Data.MappingType.Attribute));
     schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxu(),typeof(bool),"",System.Data.MappingType.Attribute));
     schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.cxt(),typeof(bool),"",System.Data.MappingType.Attribute));
-    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.dph(),typeof(Pelvera.DocKIT.Importing.Model.FillInFieldAppendType),"",System.Data.MappingType.Attribute));
+    schemaTable.Columns.Add(new System.Data.DataColumn(Resources.Messages.dph(),typeof(Pelvera.Dockit.Importing.Model.FillInFieldAppendType),"",System.Data.MappingType.Attribute));
     // At this point "column" still refers to the key column, because every later column was added
     // inline. Assigning "column" again before this line would change the key. With a primary key
     // set, adding a row whose id duplicates an existing one throws ConstraintException.
@@ -1012,25 +1012,25 @@ public string OwnerFormula {
 /// <summary>
 /// The default UseDefault is stored as DBNull. Any other action is stored as the enum value.
 /// </summary>
-public Pelvera.DocKIT.Importing.Model.FailSafeActionType FailSafeAction {
+public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+            return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
         }
         else {
             QcuuO=Resources.Messages.cyd();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+                return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
             }
             else {
-                return (Pelvera.DocKIT.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyd();
-        if (value==Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -1170,25 +1170,25 @@ public string MetadataXmlRoot {
 /// <summary>
 /// ImportAll is the default and is stored as DBNull.
 /// </summary>
-public Pelvera.DocKIT.Importing.Model.MetadataOptions MetadataImportOptions {
+public Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOptions {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+            return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
         }
         else {
             QcuuO=Resources.Messages.cxx();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+                return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
             }
             else {
-                return (Pelvera.DocKIT.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cxx();
-        if (value==Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -1298,25 +1298,25 @@ public bool IsMetadataOverwriteEnabled {
 /// UseSharePointDefault is the default and is stored as DBNull. Its column is the last one added in
 /// the constructor.
 /// </summary>
-public Pelvera.DocKIT.Importing.Model.FillInFieldAppendType FillInFieldAppendMode {
+public Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInFieldAppendMode {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
+            return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
         }
         else {
             QcuuO=Resources.Messages.dph();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
+                return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
             }
             else {
-                return (Pelvera.DocKIT.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
                 }
             }
         }
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.dph();
-        if (value==Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }

@@ -2,8 +2,8 @@ using System;
 using System.Data;
 using ExportContracts;
 using Resources;
-using Pelvera.DocKIT.Importing.Model;
-using Pelvera.DocKIT.Importing;
+using Pelvera.Dockit.Importing.Model;
+using Pelvera.Dockit.Importing;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Microsoft.SharePoint.Client;
 
@@ -42,16 +42,16 @@ namespace App.Models {
 
             // The enum-typed columns hold boxed enum values. The getters unbox them with a direct
             // cast to the same enum type.
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxx(), typeof(Pelvera.DocKIT.Importing.Model.MetadataOptions), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxx(), typeof(Pelvera.Dockit.Importing.Model.MetadataOptions), "", MappingType.Attribute));
 
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxw(), System.Type.GetType("System.String"), "", MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxv(), System.Type.GetType("System.String"), "", MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddp(), System.Type.GetType("System.String"), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dph(), typeof(Pelvera.DocKIT.Importing.Model.FillInFieldAppendType), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.dph(), typeof(Pelvera.Dockit.Importing.Model.FillInFieldAppendType), "", MappingType.Attribute));
 
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cya(), typeof(Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddm(), typeof(Pelvera.DocKIT.Importing.Model.FailSafeActionType), "", MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddo(), typeof(Pelvera.DocKIT.Importing.Model.ColumnMappingOptions), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddm(), typeof(Pelvera.Dockit.Importing.Model.FailSafeActionType), "", MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddo(), typeof(Pelvera.Dockit.Importing.Model.ColumnMappingOptions), "", MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.cxt(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Messages.ddl(), System.Type.GetType("System.Boolean"), "", MappingType.Attribute));
 
@@ -133,17 +133,17 @@ namespace App.Models {
         }
 
         ///<summary>get/set how the metadata is imported</summary>
-        public Pelvera.DocKIT.Importing.Model.MetadataOptions MetadataImportOption
+        public Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOption
         {
             get {
                 // When nothing is set, ImportAll is the value.
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 QcuuO = Messages.cxx();
 
                 if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
-                    return Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+                    return Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 else
-                    return (Pelvera.DocKIT.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.MetadataOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -152,7 +152,7 @@ namespace App.Models {
                 // The default is never stored. Setting ImportAll clears the cell to DBNull, and
                 // the getter maps DBNull back to ImportAll, so the round trip holds. The other
                 // enum setters follow the same rule with their own default.
-                if (value == Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll)
+                if (value == Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll)
                     __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
                 else
                     __nbfcebf0c7665626a77e0be88[QcuuO] = value;
@@ -222,23 +222,23 @@ namespace App.Models {
         }
 
         ///<summary>get/set how values are appended to fill-in fields</summary>
-        public Pelvera.DocKIT.Importing.Model.FillInFieldAppendType FillInAppendMode
+        public Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInAppendMode
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
+                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
                 QcuuO = Messages.dph();
 
                 if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
-                    return Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
+                    return Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues;
                 else
-                    return (Pelvera.DocKIT.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.FillInFieldAppendType)__nbfcebf0c7665626a77e0be88[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.dph();
 
                 // AlwaysAddNewValues is the default here and is stored as DBNull.
-                if (value == Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues)
+                if (value == Pelvera.Dockit.Importing.Model.FillInFieldAppendType.AlwaysAddNewValues)
                     __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
                 else
                     __nbfcebf0c7665626a77e0be88[QcuuO] = value;
@@ -246,23 +246,23 @@ namespace App.Models {
         }
 
         ///<summary>get/set the column mapping option</summary>
-        public Pelvera.DocKIT.Importing.Model.ColumnMappingOptions ColumnMappingMode
+        public Pelvera.Dockit.Importing.Model.ColumnMappingOptions ColumnMappingMode
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.DocKIT.Importing.Model.ColumnMappingOptions.UseDefault;
+                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
                 QcuuO = Messages.ddo();
 
                 if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
-                    return Pelvera.DocKIT.Importing.Model.ColumnMappingOptions.UseDefault;
+                    return Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault;
                 else
-                    return (Pelvera.DocKIT.Importing.Model.ColumnMappingOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.ColumnMappingOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.ddo();
 
                 // UseDefault is kept as DBNull and read back as UseDefault.
-                if (value == Pelvera.DocKIT.Importing.Model.ColumnMappingOptions.UseDefault)
+                if (value == Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseDefault)
                     __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
                 else
                     __nbfcebf0c7665626a77e0be88[QcuuO] = value;
@@ -294,22 +294,22 @@ namespace App.Models {
         }
 
         ///<summary>get/set the fail-safe action</summary>
-        public Pelvera.DocKIT.Importing.Model.FailSafeActionType FailSafeAction
+        public Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+                if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 QcuuO = Messages.ddn();
 
                 if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
-                    return Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+                    return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 else
-                    return (Pelvera.DocKIT.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
+                    return (Pelvera.Dockit.Importing.Model.FailSafeActionType)__nbfcebf0c7665626a77e0be88[QcuuO];
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = Messages.ddm();
 
-                if (value == Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault)
+                if (value == Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault)
                     __nbfcebf0c7665626a77e0be88[QcuuO] = System.DBNull.Value;
                 else
                     __nbfcebf0c7665626a77e0be88[QcuuO] = value;

@@ -7,9 +7,9 @@ using System.Linq;
 using System.Text;
 using System.Web;
 using Pelvera.DocKIT.Controls;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.Windows.Application.Data;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 using Messages = Resources.Messages;
 
 namespace App.Models

@@ -6,7 +6,7 @@ using System.Data.OleDb;
 using System.IO;
 using System.Text;
 using System.Web;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 
 namespace App.Models
 {

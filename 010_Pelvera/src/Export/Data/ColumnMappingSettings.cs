@@ -1,7 +1,7 @@
 using System;
 using System.Data;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using Pelvera.DocKIT.Importing.Model;
+using Pelvera.Dockit.Importing.Model;
 
 namespace Export.Data
 {

@@ -88,18 +88,18 @@ namespace Export.Data {
             // SecondaryUserIdQueryType read and write them independently.
             this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayx(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
             this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayw(), typeof(global::Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayz(), typeof(global::Pelvera.DocKIT.Importing.Model.FailSafeActionType), null, global::System.Data.MappingType.Attribute));
+            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayz(), typeof(global::Pelvera.Dockit.Importing.Model.FailSafeActionType), null, global::System.Data.MappingType.Attribute));
             this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayy(), typeof(string), null, global::System.Data.MappingType.Attribute));
             // ElementName and ElementTitle are the only columns mapped as child elements rather
             // than attributes. Changing either mapping changes the XML the table reads and writes.
             this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayv(), typeof(string), null, global::System.Data.MappingType.Element));
             this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayu(), typeof(string), null, global::System.Data.MappingType.Element));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayt(), typeof(global::Pelvera.DocKIT.Importing.Model.MetadataOptions), null, global::System.Data.MappingType.Attribute));
+            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayt(), typeof(global::Pelvera.Dockit.Importing.Model.MetadataOptions), null, global::System.Data.MappingType.Attribute));
             this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ays(), typeof(string), null, global::System.Data.MappingType.Attribute));
             this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayr(), typeof(string), null, global::System.Data.MappingType.Attribute));
             this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayq(), typeof(bool), null, global::System.Data.MappingType.Attribute));
             this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayp(), typeof(bool), null, global::System.Data.MappingType.Attribute));
-            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayo(), typeof(global::Pelvera.DocKIT.Importing.Model.FillInFieldAppendType), null, global::System.Data.MappingType.Attribute));
+            this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new global::System.Data.DataColumn(ImportMessages.ayo(), typeof(global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType), null, global::System.Data.MappingType.Attribute));
             // Set after all columns exist. PrimaryKey makes the key column unique and non-null,
             // and auto-increment satisfies both for every added row.
             this.__nfe022c77cf1889b12ae4fc92.PrimaryKey = new global::System.Data.DataColumn[] {
@@ -1152,23 +1152,23 @@ namespace Export.Data {
         /// Default is the named member UseDefault, not a cast number. Writing UseDefault stores
         /// DBNull, and a missing value reads back as UseDefault.
         /// </summary>
-        public global::Pelvera.DocKIT.Importing.Model.FailSafeActionType FailSafeAction {
+        public global::Pelvera.Dockit.Importing.Model.FailSafeActionType FailSafeAction {
             get {
                 if ((base.__n454c6f140f66666ed64a6c90() == false)) {
-                    return global::Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+                    return global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 }
                 this.columnName = ImportMessages.ayz();
                 if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
-                    return global::Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault;
+                    return global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Importing.Model.FailSafeActionType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.Dockit.Importing.Model.FailSafeActionType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayz();
-                if ((value == global::Pelvera.DocKIT.Importing.Model.FailSafeActionType.UseDefault)) {
+                if ((value == global::Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault)) {
                     this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
@@ -1324,23 +1324,23 @@ namespace Export.Data {
         /// Default is ImportAll. Writing ImportAll stores DBNull, and a missing value reads back as
         /// ImportAll.
         /// </summary>
-        public global::Pelvera.DocKIT.Importing.Model.MetadataOptions MetadataImportOption {
+        public global::Pelvera.Dockit.Importing.Model.MetadataOptions MetadataImportOption {
             get {
                 if ((base.__n454c6f140f66666ed64a6c90() == false)) {
-                    return global::Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+                    return global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 }
                 this.columnName = ImportMessages.ayt();
                 if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
-                    return global::Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll;
+                    return global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll;
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Importing.Model.MetadataOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.Dockit.Importing.Model.MetadataOptions)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayt();
-                if ((value == global::Pelvera.DocKIT.Importing.Model.MetadataOptions.ImportAll)) {
+                if ((value == global::Pelvera.Dockit.Importing.Model.MetadataOptions.ImportAll)) {
                     this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {
@@ -1454,23 +1454,23 @@ namespace Export.Data {
         /// Default is UseSharePointDefault. Writing it stores DBNull, and a missing value reads
         /// back as UseSharePointDefault.
         /// </summary>
-        public global::Pelvera.DocKIT.Importing.Model.FillInFieldAppendType FillInAppendMode {
+        public global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType FillInAppendMode {
             get {
                 if ((base.__n454c6f140f66666ed64a6c90() == false)) {
-                    return global::Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
+                    return global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
                 }
                 this.columnName = ImportMessages.ayo();
                 if ((global::System.DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.columnName]) == true)) {
-                    return global::Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
+                    return global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault;
                 }
                 else {
-                    return ((global::Pelvera.DocKIT.Importing.Model.FillInFieldAppendType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
+                    return ((global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType)(this.__nbfcebf0c7665626a77e0be88[this.columnName]));
                 }
             }
             set {
                 base.__n444fcef151d2d7ece3fc9587();
                 this.columnName = ImportMessages.ayo();
-                if ((value == global::Pelvera.DocKIT.Importing.Model.FillInFieldAppendType.UseSharePointDefault)) {
+                if ((value == global::Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault)) {
                     this.__nbfcebf0c7665626a77e0be88[this.columnName] = global::System.Convert.DBNull;
                 }
                 else {

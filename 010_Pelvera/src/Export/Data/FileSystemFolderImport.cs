@@ -167,7 +167,7 @@ namespace Export.Data {
             if (!System.IO.File.Exists(metadataFile)) {
                 errorMessage = ImportMessages.MetadataFileMissing();
                 hasError = true;
-                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist, ImportMessages.MetadataFileNotFoundActivity());
+                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist, ImportMessages.MetadataFileNotFoundActivity());
             } else {
                 System.Text.StringBuilder connectionString = new System.Text.StringBuilder(Contracts.ConnectionStringHelper.BuildConnectionString(metadataFile, ref sheetName));
                 try {
@@ -207,7 +207,7 @@ namespace Export.Data {
                         ReportFieldValidation();
                     }
                     else {
-                        App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.PathFieldCheck, ImportMessages.PathColumnFound());
+                        App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck, ImportMessages.PathColumnFound());
                         string projectType = base.GetProjectType();
                         if (projectType == ImportMessages.FileShareProjectType()) {
                             // A table holding only the path column has no metadata fields to
@@ -228,10 +228,10 @@ namespace Export.Data {
                                 if ((previewTable.Columns.IndexOf(ImportMessages.DestinationPathColumn()) == -1)) {
                                     errorMessage = ImportMessages.DestinationPathColumnMissing();
                                     hasError = true;
-                                    App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnNotFound());
+                                    App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnNotFound());
                                 }
                                 else {
-                                    App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnFound());
+                                    App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnFound());
                                 }
                             }
                         }
@@ -239,10 +239,10 @@ namespace Export.Data {
                             if ((previewTable.Columns.IndexOf(ImportMessages.DestinationPathColumn()) == -1)) {
                                 errorMessage = ImportMessages.DestinationColumnRequired();
                                 hasError = true;
-                                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnAbsent());
+                                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnAbsent());
                             }
                             else {
-                                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnFound());
+                                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnFound());
                             }
                         }
                         ReportFieldValidation();
@@ -307,7 +307,7 @@ namespace Export.Data {
             if (!System.IO.File.Exists(metadataFile)) {
                 errorMessage = ImportMessages.MetadataFileMissing();
                 hasError = true;
-                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist, ImportMessages.MetadataFileNotFoundActivity());
+                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DoesMetadataFileExist, ImportMessages.MetadataFileNotFoundActivity());
             } else {
                 System.Text.StringBuilder connectionString = new System.Text.StringBuilder(Contracts.ConnectionStringHelper.BuildConnectionString(metadataFile, ref sheetName));
                 try {
@@ -351,10 +351,10 @@ namespace Export.Data {
                                 if ((previewTable.Columns.IndexOf(ImportMessages.DestinationPathColumn()) == -1)) {
                                     errorMessage = ImportMessages.DestinationPathColumnMissing();
                                     hasError = true;
-                                    App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnNotFound());
+                                    App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnNotFound());
                                 }
                                 else {
-                                    App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnFound());
+                                    App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnFound());
                                 }
                             }
                         }
@@ -362,7 +362,7 @@ namespace Export.Data {
                             if ((previewTable.Columns.IndexOf(ImportMessages.DestinationPathColumn()) == -1)) {
                                 errorMessage = ImportMessages.DestinationColumnRequiredForRestructure();
                                 hasError = true;
-                                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnAbsent());
+                                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, ImportMessages.DestinationPathColumnAbsent());
                             }
                         }
                         ReportFieldValidation();
@@ -504,20 +504,20 @@ namespace Export.Data {
                     destinationValidation = destinationValidation + ImportMessages.ColumnMissingDetail();
                 }
             }
-            App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.PathFieldCheck, pathCheck);
+            App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldCheck, pathCheck);
             // An empty validation string means every applicable check passed.
-            App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.PathFieldValidate, ((pathValidation == "") 
+            App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.PathFieldValidate, ((pathValidation == "") 
                             ? ImportMessages.ValidationPassed() : pathValidation));
-            App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, destinationCheck);
-            App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldValidate, ((destinationValidation == "") 
+            App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldCheck, destinationCheck);
+            App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.DestinationPathFieldValidate, ((destinationValidation == "") 
                             ? ImportMessages.ValidationPassed() : destinationValidation));
             // A single column means only the key path column exists, so no metadata fields were
             // found.
             if ((previewTable.Columns.Count == 1)) {
-                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields, ImportMessages.NoMetadataFieldsFound());
+                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields, ImportMessages.NoMetadataFieldsFound());
             }
             else {
-                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.DocKIT.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields, ImportMessages.ValidationPassed());
+                App.Importing.ProcessManager.Instance.UpdateTaskActivity(Pelvera.Dockit.Importing.ProcessManagement.TaskActivityType.ReadMetadataFields, ImportMessages.ValidationPassed());
             }
         }
         

@@ -7,7 +7,7 @@ using System.Linq;
 using System.Text;
 using App.Importing;
 using Contracts;
-using Pelvera.DocKIT.Importing.ProcessManagement;
+using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.Windows.Application.Data;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Usage;

@@ -4,18 +4,18 @@ using System.ComponentModel;
 using System.Diagnostics;
 using System.Web.Services;
 
-namespace Pelvera.DocKIT.Importing.DocKITListManagement12
+namespace Pelvera.Dockit.Importing.DocKITListManagement12
 {
 	[GeneratedCode("System.Web.Services", "4.6.79.0")]
 	public delegate void BlockedFileTypesCompletedEventHandler(object sender, BlockedFileTypesCompletedEventArgs e);
 }
-namespace Pelvera.DocKIT.Importing.DocKITListManagement12
+namespace Pelvera.Dockit.Importing.DocKITListManagement12
 {
 	[GeneratedCode("System.Web.Services", "4.6.79.0")]
 	public delegate void MaximumUploadSizeCompletedEventHandler(object sender, MaximumUploadSizeCompletedEventArgs e);
 }
 
-namespace Pelvera.DocKIT.Importing.DocKITListManagement12
+namespace Pelvera.Dockit.Importing.DocKITListManagement12
 {
 	[GeneratedCode("System.Web.Services", "4.6.79.0"), DebuggerStepThrough, DesignerCategory("code")]
 	public class BlockedFileTypesCompletedEventArgs : AsyncCompletedEventArgs
@@ -38,7 +38,7 @@ namespace Pelvera.DocKIT.Importing.DocKITListManagement12
 	}
 }
 
-namespace Pelvera.DocKIT.Importing.DocKITListManagement12
+namespace Pelvera.Dockit.Importing.DocKITListManagement12
 {
 	[GeneratedCode("System.Web.Services", "4.6.79.0"), DesignerCategory("code"), DebuggerStepThrough]
 	public class MaximumUploadSizeCompletedEventArgs : AsyncCompletedEventArgs

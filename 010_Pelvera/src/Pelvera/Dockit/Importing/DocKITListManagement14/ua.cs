@@ -4,22 +4,22 @@ using System.ComponentModel;
 using System.Diagnostics;
 using System.Web.Services;
 
-namespace Pelvera.DocKIT.Importing.DocKITListManagement14
+namespace Pelvera.Dockit.Importing.DocKITListManagement14
 {
 	[GeneratedCode("System.Web.Services", "4.6.79.0")]
 	public delegate void BlockedFileTypesCompletedEventHandler(object sender, BlockedFileTypesCompletedEventArgs e);
 }
-namespace Pelvera.DocKIT.Importing.DocKITListManagement14
+namespace Pelvera.Dockit.Importing.DocKITListManagement14
 {
 	[GeneratedCode("System.Web.Services", "4.6.79.0")]
 	public delegate void CaptureDocumentSetVersionCompletedEventHandler(object sender, AsyncCompletedEventArgs e);
 }
-namespace Pelvera.DocKIT.Importing.DocKITListManagement14
+namespace Pelvera.Dockit.Importing.DocKITListManagement14
 {
 	[GeneratedCode("System.Web.Services", "4.6.79.0")]
 	public delegate void MaximumUploadSizeCompletedEventHandler(object sender, MaximumUploadSizeCompletedEventArgs e);
 }
-namespace Pelvera.DocKIT.Importing.DocKITListManagement14
+namespace Pelvera.Dockit.Importing.DocKITListManagement14
 {
 	[DebuggerStepThrough, DesignerCategory("code"), GeneratedCode("System.Web.Services", "4.6.79.0")]
 	public class BlockedFileTypesCompletedEventArgs : AsyncCompletedEventArgs
@@ -41,7 +41,7 @@ namespace Pelvera.DocKIT.Importing.DocKITListManagement14
 		private object[] results;
 	}
 }
-namespace Pelvera.DocKIT.Importing.DocKITListManagement14
+namespace Pelvera.Dockit.Importing.DocKITListManagement14
 {
 	[DesignerCategory("code"), DebuggerStepThrough, GeneratedCode("System.Web.Services", "4.6.79.0")]
 	public class MaximumUploadSizeCompletedEventArgs : AsyncCompletedEventArgs

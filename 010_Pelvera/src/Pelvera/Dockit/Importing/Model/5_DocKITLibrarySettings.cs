@@ -1,4 +1,4 @@
-namespace Pelvera.DocKIT.Importing.Model
+namespace Pelvera.Dockit.Importing.Model
 {
     /// <summary>
     /// Members have implicit values starting at 0. Reordering them changes any stored numeric

@@ -1,6 +1,6 @@
 using System;
 using System.Data;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 namespace Pelvera.Dockit.Importing.Model
 {
     #region BatchFile
@@ -9,7 +9,7 @@ namespace Pelvera.Dockit.Importing.Model
     /// A single-row settings table holding the batch file name and sheet name, stored as XML
     /// attributes.
     /// </summary>
-    public class BatchFile : Pelvera.DMS.SingleRowTable
+    public class BatchFile : Pelvera.DocKIT.SingleRowTable
     {
         internal BatchFile()
         {

@@ -1,6 +1,6 @@
 using System;
 using System.Data;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 
 namespace Pelvera.Dockit.Importing.Model
 {
@@ -9,7 +9,7 @@ namespace Pelvera.Dockit.Importing.Model
     /// <summary>
     /// A single-row settings table for the document content type source and its source type.
     /// </summary>
-    public class DocumentContentType  : Pelvera.DMS.SingleRowTable
+    public class DocumentContentType  : Pelvera.DocKIT.SingleRowTable
     {
         internal DocumentContentType()
         {

@@ -1,11 +1,11 @@
 using System;
 using System.Data;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 namespace Pelvera.Dockit.Importing.Model
 {
       #region Folder Content Type
     //Folder ContentType
-    public class FolderContentType : Pelvera.DMS.SingleRowTable
+    public class FolderContentType : Pelvera.DocKIT.SingleRowTable
     {
         internal FolderContentType()
         {

@@ -1,6 +1,6 @@
 using System;
 using System.Data;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 
 namespace Pelvera.Dockit.Importing.Model
 {
@@ -10,7 +10,7 @@ namespace Pelvera.Dockit.Importing.Model
     /// A single-row table holding the folder metadata rule options, plus a separate rule list in
     /// Rules. Each getter falls back to a default when the row or value is missing.
     /// </summary>
-    public class FolderMetadataRuleSettings : Pelvera.DMS.SingleRowTable
+    public class FolderMetadataRuleSettings : Pelvera.DocKIT.SingleRowTable
     {
         private FolderMetadataRule rules;
         internal FolderMetadataRuleSettings()

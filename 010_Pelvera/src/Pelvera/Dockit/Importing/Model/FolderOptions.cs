@@ -7,7 +7,7 @@ using Pelvera.Windows.Application.Data;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.Dockit.Importing.Controller;
-using Pelvera.Dockit.Importing.ProcessManagement.TaskValidator;
+using static Pelvera.Dockit.Importing.ProcessManagement.TaskValidator;
 
 namespace Pelvera.Dockit.Importing.Model
 {

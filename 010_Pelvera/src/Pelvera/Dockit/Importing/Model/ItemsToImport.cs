@@ -11,7 +11,7 @@ using Pelvera.Windows.Application.Logging;
 using Pelvera.Dockit.Importing.Model;
 using System.Linq;
 using Pelvera.Dockit.Importing.Controller;
-using Pelvera.Dockit.Importing.ProcessManagement.TaskValidator;
+using static Pelvera.Dockit.Importing.ProcessManagement.TaskValidator;
 
 namespace Pelvera.Dockit.Importing.Model
 {

@@ -252,7 +252,7 @@ namespace Pelvera.Dockit.Importing.Model
             {
                 // The provider name is passed by ref, so GenerateConnectionString may change which
                 // provider ends up in the connection string.
-                string _connectionString = new StringBuilder(Pelvera.DMS.FileInfoFetcher.GenerateConnectionString(this.ReimportItemActivityErrorPath, ref connectionProvider)).ToString();
+                string _connectionString = new StringBuilder(Pelvera.DocKIT.FileInfoFetcher.GenerateConnectionString(this.ReimportItemActivityErrorPath, ref connectionProvider)).ToString();
                 _comparisonConnection = new OleDbConnection(_connectionString);
                 _comparisonConnection.Open();
                 errorLogTableRowCount = 0;

@@ -115,7 +115,7 @@ namespace Pelvera.Dockit.Importing.Model
                 // Without a row there is nothing to read. Returning the default here lets a
                 // freshly created settings object be queried without creating a row.
                 if (!rowExists)
-                    return ContentTypeOptions.Default;
+                    return ContentTypeOptions.UseDefault;
 
                 // m_FieldName is shared state, assigned immediately before each row access. Every
                 // accessor sets it first, so a read or write never uses a name left over from
@@ -126,7 +126,7 @@ namespace Pelvera.Dockit.Importing.Model
                 // enum. DBNull stands for "never set" and maps back to the same default the setter
                 // clears.
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? ContentTypeOptions.Default
+                    ? ContentTypeOptions.UseDefault
                     : (ContentTypeOptions)m_DataRow[m_FieldName];
             }
             set
@@ -140,7 +140,7 @@ namespace Pelvera.Dockit.Importing.Model
                 // The default is stored as DBNull rather than as the enum value. The saved row
                 // then carries only non-default choices, and the getter maps DBNull back to
                 // Default, so the round trip is lossless.
-                if (value == ContentTypeOptions.Default)
+                if (value == ContentTypeOptions.UseDefault)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -183,12 +183,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return ContentTypeOptions.Default;
+                    return ContentTypeOptions.UseDefault;
 
                 m_FieldName = ColumnNames.MetadataFolderContentTypeOption;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? ContentTypeOptions.Default
+                    ? ContentTypeOptions.UseDefault
                     : (ContentTypeOptions)m_DataRow[m_FieldName];
             }
             set
@@ -197,7 +197,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFolderContentTypeOption;
 
-                if (value == ContentTypeOptions.Default)
+                if (value == ContentTypeOptions.UseDefault)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -240,12 +240,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return ContentApprovalStatusOptions.Default;
+                    return ContentApprovalStatusOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFileContentApprovalStatus;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? ContentApprovalStatusOptions.Default
+                    ? ContentApprovalStatusOptions.None
                     : (ContentApprovalStatusOptions)m_DataRow[m_FieldName];
             }
             set
@@ -254,7 +254,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFileContentApprovalStatus;
                 
-                if (value == ContentApprovalStatusOptions.Default)
+                if (value == ContentApprovalStatusOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -321,12 +321,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return ContentApprovalStatusOptions.Default;
+                    return ContentApprovalStatusOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFolderContentApprovalStatus;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? ContentApprovalStatusOptions.Default
+                    ? ContentApprovalStatusOptions.None
                     : (ContentApprovalStatusOptions)m_DataRow[m_FieldName];
             }
             set
@@ -335,7 +335,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFolderContentApprovalStatus;
                 
-                if (value == ContentApprovalStatusOptions.Default)
+                if (value == ContentApprovalStatusOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -433,12 +433,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return SystemDateUpdateOptions.Default;
+                    return SystemDateUpdateOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFileCreatedDateOptions;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? SystemDateUpdateOptions.Default
+                    ? SystemDateUpdateOptions.None
                     : (SystemDateUpdateOptions)m_DataRow[m_FieldName];
             }
             set
@@ -447,7 +447,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFileCreatedDateOptions;
                 
-                if (value == SystemDateUpdateOptions.Default)
+                if (value == SystemDateUpdateOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -513,12 +513,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return SystemDateUpdateOptions.Default;
+                    return SystemDateUpdateOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFolderCreatedDateOptions;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? SystemDateUpdateOptions.Default
+                    ? SystemDateUpdateOptions.None
                     : (SystemDateUpdateOptions)m_DataRow[m_FieldName];
             }
             set
@@ -527,7 +527,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFolderCreatedDateOptions;
                 
-                if (value == SystemDateUpdateOptions.Default)
+                if (value == SystemDateUpdateOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -589,12 +589,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return SystemDateUpdateOptions.Default;
+                    return SystemDateUpdateOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFileModifiedDateOptions;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? SystemDateUpdateOptions.Default
+                    ? SystemDateUpdateOptions.None
                     : (SystemDateUpdateOptions)m_DataRow[m_FieldName];
             }
             set
@@ -603,7 +603,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFileModifiedDateOptions;
                 
-                if (value == SystemDateUpdateOptions.Default)
+                if (value == SystemDateUpdateOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -665,12 +665,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return SystemDateUpdateOptions.Default;
+                    return SystemDateUpdateOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFolderModifiedDateOptions;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? SystemDateUpdateOptions.Default
+                    ? SystemDateUpdateOptions.None
                     : (SystemDateUpdateOptions)m_DataRow[m_FieldName];
             }
             set
@@ -679,7 +679,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFolderModifiedDateOptions;
                 
-                if (value == SystemDateUpdateOptions.Default)
+                if (value == SystemDateUpdateOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -809,12 +809,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return SystemUserUpdateOptions.Default;
+                    return SystemUserUpdateOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFileCreatedByOptions;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? SystemUserUpdateOptions.Default
+                    ? SystemUserUpdateOptions.None
                     : (SystemUserUpdateOptions)m_DataRow[m_FieldName];
             }
             set
@@ -823,7 +823,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFileCreatedByOptions;
                 
-                if (value == SystemUserUpdateOptions.Default)
+                if (value == SystemUserUpdateOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -888,12 +888,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return SystemUserUpdateOptions.Default;
+                    return SystemUserUpdateOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFolderCreatedByOptions;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? SystemUserUpdateOptions.Default
+                    ? SystemUserUpdateOptions.None
                     : (SystemUserUpdateOptions)m_DataRow[m_FieldName];
             }
             set
@@ -902,7 +902,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFolderCreatedByOptions;
 
-                if (value == SystemUserUpdateOptions.Default)
+                if (value == SystemUserUpdateOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -964,12 +964,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return SystemUserUpdateOptions.Default;
+                    return SystemUserUpdateOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFileModifiedByOptions;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? SystemUserUpdateOptions.Default
+                    ? SystemUserUpdateOptions.None
                     : (SystemUserUpdateOptions)m_DataRow[m_FieldName];
             }
             set
@@ -978,7 +978,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFileModifiedByOptions;
                 
-                if (value == SystemUserUpdateOptions.Default)
+                if (value == SystemUserUpdateOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -1040,12 +1040,12 @@ namespace Pelvera.Dockit.Importing.Model
             get
             {
                 if (!rowExists)
-                    return SystemUserUpdateOptions.Default;
+                    return SystemUserUpdateOptions.None;
 
                 m_FieldName = ColumnNames.MetadataFolderModifiedByOptions;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? SystemUserUpdateOptions.Default
+                    ? SystemUserUpdateOptions.None
                     : (SystemUserUpdateOptions)m_DataRow[m_FieldName];
             }
             set
@@ -1054,7 +1054,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataFolderModifiedByOptions;
                 
-                if (value == SystemUserUpdateOptions.Default)
+                if (value == SystemUserUpdateOptions.None)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -1156,12 +1156,12 @@ namespace Pelvera.Dockit.Importing.Model
                 // Username is the default identity lookup. Assigning Username clears the column,
                 // so only other lookup types are persisted.
                 if (!rowExists)
-                    return UserIDQueryType.Username;
+                    return UserIDQueryType.UserName;
 
                 m_FieldName = ColumnNames.MetadataSystemUserIDQueryType;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? UserIDQueryType.Username 
+                    ? UserIDQueryType.UserName 
                     : (UserIDQueryType)m_DataRow[m_FieldName];
             }
             set
@@ -1172,7 +1172,7 @@ namespace Pelvera.Dockit.Importing.Model
                 
                 // Storing Username as DBNull keeps this column empty in the common case. The
                 // getter restores Username for DBNull.
-                if (value == UserIDQueryType.Username)
+                if (value == UserIDQueryType.UserName)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;
@@ -1185,12 +1185,12 @@ namespace Pelvera.Dockit.Importing.Model
                 // This is separate from SystemUserIDQueryType and has its own column. The two
                 // lookup types can differ, and both default to Username.
                 if (!rowExists)
-                    return UserIDQueryType.Username;
+                    return UserIDQueryType.UserName;
 
                 m_FieldName = ColumnNames.MetadataUserIDQueryType;
 
                 return m_DataRow[m_FieldName].Equals(DBNull.Value)
-                    ? UserIDQueryType.Username
+                    ? UserIDQueryType.UserName
                     : (UserIDQueryType)m_DataRow[m_FieldName];
             }
             set
@@ -1199,7 +1199,7 @@ namespace Pelvera.Dockit.Importing.Model
 
                 m_FieldName = ColumnNames.MetadataUserIDQueryType;
                 
-                if (value == UserIDQueryType.Username)
+                if (value == UserIDQueryType.UserName)
                     m_DataRow[m_FieldName] = DBNull.Value;
                 else
                     m_DataRow[m_FieldName] = value;

@@ -1,4 +1,4 @@
-namespace Pelvera.DocKIT.Importing.Model
+namespace Pelvera.Dockit.Importing.Model
 {
     /// <summary>
     /// Represents the options used when dealing with old system user values.

@@ -7,7 +7,7 @@ using System.Web;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using System.IO;
-using Pelvera.Dockit.Importing.ProcessManagement.TaskValidator;
+using static Pelvera.Dockit.Importing.ProcessManagement.TaskValidator;
 using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.Windows.Application.Text;
 using Pelvera.SharePoint.Remoting;
@@ -589,10 +589,10 @@ namespace Pelvera.Dockit.Importing.Model
         /// The reimport flag is set before the base save so it is written with the task. The item
         /// list is saved only for imports, and only after the base save succeeds.
         /// </summary>
-        public override bool Save(bool doesincludeSchedule)
+        public virtual bool Save(bool doesincludeSchedule)
         {
             this.CreatedThroughReimportFeature = this.IsReimportTaskCreation || this.IsTaskReimport;
-            if (base.Save(doesincludeSchedule) == false)
+            if (base.Save() == false)
             {
                 return false;
             }

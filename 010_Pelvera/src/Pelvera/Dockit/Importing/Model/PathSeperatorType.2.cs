@@ -1,4 +1,4 @@
-namespace Pelvera.DocKIT.Importing.Model
+namespace Pelvera.Dockit.Importing.Model
 {
     /// <summary>
     /// Lists which character or symbol separates the parts of a path.

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Xml.Linq;
 using Pelvera.XPlica.Exporting.Metadata;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
     /// <summary>

@@ -13,7 +13,7 @@ using Pelvera.DMS.Controls;
 using Pelvera.Dockit.Importing;
 using Pelvera.Dockit.Importing.ConsoleApplication.Controls;
 using Pelvera.Windows.Application.Usage;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.Windows.Application.Logging.ActivityLog;
 using Pelvera.SharePoint.Remoting.Search;
 using SPClient = Microsoft.SharePoint.Client;

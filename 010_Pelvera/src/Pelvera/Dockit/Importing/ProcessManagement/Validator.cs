@@ -2,7 +2,7 @@ using System;
 using System.Data;
 using Pelvera.Windows.Application.Text;
 using Pelvera.Dockit.Importing.Model;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {

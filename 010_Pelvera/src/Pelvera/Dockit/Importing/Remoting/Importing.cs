@@ -1,10 +1,10 @@
 using System.Web;
 using System.Web.Hosting;
 using System.Web.Configuration;
-using Pelvera.DocKIT.Importing;
-using Pelvera.DocKIT.Importing.Remoting;
+using Pelvera.Dockit.Importing;
+using Pelvera.Dockit.Importing.Remoting;
 
-namespace Pelvera.DocKIT.Importing.Remoting {
+namespace Pelvera.Dockit.Importing.Remoting {
     #region Enums
 
 

@@ -1,0 +1,11 @@
+using System.Collections.Generic;
+
+namespace Pelvera.Dockit.Importing.Model
+{
+    /// <summary>
+    /// The OneDrive users of a site's settings (SiteDetails.Users), kept beside the site row and not in it.
+    /// </summary>
+    public class OneDriveUsers : List<string>
+    {
+    }
+}

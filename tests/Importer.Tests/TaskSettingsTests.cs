@@ -1,0 +1,80 @@
+using System;
+using System.IO;
+using Pelvera.DocKIT.Controls;
+using Pelvera.Dockit.Importing.Model;
+using Xunit;
+
+namespace Importer.Tests
+{
+    /// <summary>
+    /// The importer task's settings as the wizard saves them and the runner reads them back: the ground of
+    /// every job.
+    /// </summary>
+    public class TaskSettingsTests : IDisposable
+    {
+        private readonly string _folder;
+
+        public TaskSettingsTests()
+        {
+            _folder = Path.Combine(Path.GetTempPath(), "importer_task_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(_folder);
+            // The schedule stand-in keeps its jobs in this folder.
+            Environment.SetEnvironmentVariable(VSSSCHEDULEMGR.JobScheduler.StoreVariable, _folder);
+        }
+
+        public void Dispose()
+        {
+            Environment.SetEnvironmentVariable(VSSSCHEDULEMGR.JobScheduler.StoreVariable, null);
+            try { Directory.Delete(_folder, true); } catch { }
+        }
+
+        /// <summary>
+        /// A new task as the wizard starts it: no name yet, so nothing is read; named and placed before saving.
+        /// </summary>
+        private TaskSettings NewTask(string name)
+        {
+            var settings = new TaskSettings("", TaskTypes.SharepointOnlineImport);
+            settings.TaskName = name;
+            settings.TaskSettingsPath = _folder;
+            return settings;
+        }
+
+        [Fact]
+        public void SavedSettingsAreReadBackByTheNextRun()
+        {
+            var settings = NewTask("Import1");
+            settings.Metadata.FileContentTypeOption = ContentTypeOptions.Specified;
+            settings.Metadata.FileContentType = "Invoice";
+            settings.SourceMoveItem.MoveOption = SourceMoveItem.MoveOptions.MoveAllFiles;
+            settings.SourceMoveItem.TargetLocation = @"C:\Done";
+            settings.Description = "Quarterly reports";
+            settings.IncrementalMigrationDetails.PerformIncrementalMigration = true;
+            settings.IncrementalMigrationDetails.ChangedType = IncrementalMigrationDetails.ChangedTypes.LastNDays;
+            settings.IncrementalMigrationDetails.NDays = "10";
+            Assert.True(settings.Save(true));
+
+            var read = new TaskSettings("Import1", TaskTypes.SharepointOnlineImport, _folder);
+            Assert.Equal(ContentTypeOptions.Specified, read.Metadata.FileContentTypeOption);
+            Assert.Equal("Invoice", read.Metadata.FileContentType);
+            Assert.Equal(SourceMoveItem.MoveOptions.MoveAllFiles, read.SourceMoveItem.MoveOption);
+            Assert.Equal(@"C:\Done", read.SourceMoveItem.TargetLocation);
+            Assert.Equal("Quarterly reports", read.Description);
+            Assert.True(read.IncrementalMigrationDetails.PerformIncrementalMigration);
+            Assert.Equal(IncrementalMigrationDetails.ChangedTypes.LastNDays, read.IncrementalMigrationDetails.ChangedType);
+            Assert.Equal("10", read.IncrementalMigrationDetails.NDays);
+        }
+
+        [Fact]
+        public void DefaultChoicesAreNotWrittenAndReadBackAsDefaults()
+        {
+            var settings = NewTask("Import2");
+            settings.Metadata.FileContentTypeOption = ContentTypeOptions.UseDefault;
+            settings.Save(true);
+
+            var read = new TaskSettings("Import2", TaskTypes.SharepointOnlineImport, _folder);
+            Assert.Equal(ContentTypeOptions.UseDefault, read.Metadata.FileContentTypeOption);
+            Assert.Equal(SourceMoveItem.MoveOptions.None, read.SourceMoveItem.MoveOption);
+            Assert.False(read.IncrementalMigrationDetails.PerformIncrementalMigration);
+        }
+    }
+}
