@@ -4,6 +4,9 @@
 ' handle (Connect) in the folder named by the environment variable PELVERA_SCHEDULER_STORE, or
 ' else in the user's local application data folder (Pelvera\Scheduler). Changes reach the file on
 ' Save. Nothing is ever started: the stand-in stores jobs and triggers, it runs none of them.
+' The scheduler is called in two forms: Connect/NewTask/GetTask/Save and, from the migrator's
+' ScheduleTaskSettings, ScheduleHandle/Addtask/EditTask/Job/GetTasks/SaveTask; both reach the
+' same jobs.
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Xml.Linq
@@ -28,6 +31,18 @@ Namespace VSSSCHEDULEMGR
             Set(ByVal value As String)
                 _handle = If(value, String.Empty)
                 Load()
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The same handle as Connect, under the name the migrator's schedule settings use.
+        ''' </summary>
+        Public Property ScheduleHandle() As String
+            Get
+                Return Connect
+            End Get
+            Set(ByVal value As String)
+                Connect = value
             End Set
         End Property
 
@@ -62,6 +77,43 @@ Namespace VSSSCHEDULEMGR
             count = names.Length
             Return names
         End Function
+
+        ''' <summary>
+        ''' The names of all jobs with the scheduler's ".job" extension; count receives their number.
+        ''' </summary>
+        Public Function GetTasks(ByRef count As Object) As Object
+            Dim names(_jobs.Count - 1) As String
+            For i As Integer = 0 To _jobs.Count - 1
+                names(i) = _jobs(i).Name & JobExtension
+            Next
+            count = names.Length
+            Return names
+        End Function
+
+        ''' <summary>
+        ''' The job of that name (with or without ".job"), or Nothing.
+        ''' </summary>
+        Public Function Job(ByVal name As String) As ScheduledJob
+            Return Find(name)
+        End Function
+
+        ''' <summary>
+        ''' The job of that name for changing; a missing job is an error.
+        ''' </summary>
+        Public Function EditTask(ByVal name As String) As ScheduledJob
+            Return GetTask(name)
+        End Function
+
+        ''' <summary>
+        ''' Adds a job of that name, as NewTask; it reaches the store on SaveTask.
+        ''' </summary>
+        Public Sub Addtask(ByVal name As String)
+            NewTask(StripExtension(name))
+        End Sub
+
+        Public Sub SaveTask()
+            Save()
+        End Sub
 
         ''' <summary>
         ''' The job of that name, or Nothing.
@@ -119,7 +171,17 @@ Namespace VSSSCHEDULEMGR
             End If
         End Sub
 
+        Private Const JobExtension As String = ".job"
+
+        Private Shared Function StripExtension(ByVal name As String) As String
+            If name IsNot Nothing AndAlso name.EndsWith(JobExtension, StringComparison.OrdinalIgnoreCase) Then
+                Return name.Substring(0, name.Length - JobExtension.Length)
+            End If
+            Return name
+        End Function
+
         Private Function Find(ByVal name As String) As ScheduledJob
+            name = StripExtension(name)
             For Each job As ScheduledJob In _jobs
                 If String.Equals(job.Name, name, StringComparison.OrdinalIgnoreCase) Then
                     Return job

@@ -32,6 +32,77 @@ Namespace VSSSCHEDULEMGR
         Private Property RepetitionInterval() As Integer
         Private Property StopAtDurationEnd() As Integer
 
+        ' The names under which the migrator's schedule settings read and write the same values.
+        Public Property ScheduleType() As Integer
+            Get
+                Return Type
+            End Get
+            Set(ByVal value As Integer)
+                Type = value
+            End Set
+        End Property
+
+        Public Property StartDate() As String
+            Get
+                Return StartBoundary
+            End Get
+            Set(ByVal value As String)
+                StartBoundary = If(value, String.Empty)
+            End Set
+        End Property
+
+        Public Property EndDate() As String
+            Get
+                Return EndBoundary
+            End Get
+            Set(ByVal value As String)
+                EndBoundary = If(value, String.Empty)
+            End Set
+        End Property
+
+        Public Sub SetDaysInterval(ByVal daysInterval As Integer)
+            SetDaily(daysInterval)
+        End Sub
+
+        Public Sub GetDaysInterval(ByRef daysInterval As Object)
+            GetDaily(daysInterval)
+        End Sub
+
+        Public Sub SetWeekInfo(ByVal weeksInterval As Integer, ByVal weekDayNames As String)
+            SetWeekly(weeksInterval, weekDayNames)
+        End Sub
+
+        Public Sub GetWeekInfo(ByRef weeksInterval As Object, ByRef weekDayNames As Object)
+            GetWeekly(weeksInterval, weekDayNames)
+        End Sub
+
+        Public Sub SetMonthlyDateInfo(ByVal day As Integer, ByVal monthNames As String)
+            SetMonthlyDate(day, monthNames)
+        End Sub
+
+        Public Sub GetMonthlyDateInfo(ByRef day As Object, ByRef monthNames As Object)
+            GetMonthlyDate(day, monthNames)
+        End Sub
+
+        Public Sub SetMonthlyDOWInfo(ByVal part As Integer, ByVal days As Integer, ByVal monthNames As String)
+            SetMonthlyDOW(part, days, monthNames)
+        End Sub
+
+        Public Sub GetMonthlyDOWInfo(ByRef part As Object, ByRef days As Object, ByRef monthNames As Object)
+            GetMonthlyDOW(part, days, monthNames)
+        End Sub
+
+        ''' <summary>
+        ''' Repeat for duration minutes every count minutes; Get gives them back count first.
+        ''' </summary>
+        Public Sub SetRepeatTask(ByVal duration As Integer, ByVal count As Integer, ByVal stopType As Integer)
+            SetRepetitionPattern(duration, count, stopType)
+        End Sub
+
+        Public Sub GetRepeatTask(ByRef count As Object, ByRef duration As Object, ByRef stopType As Object)
+            GetRepetitionPattern(duration, count, stopType)
+        End Sub
+
         Public Sub SetDaily(ByVal daysInterval As Integer)
             Interval = daysInterval
         End Sub

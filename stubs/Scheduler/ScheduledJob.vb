@@ -15,6 +15,7 @@ Namespace VSSSCHEDULEMGR
             Me.Parameters = String.Empty
             Me.Comment = String.Empty
             Me.LastRun = String.Empty
+            Me.ApplicationName = String.Empty
         End Sub
 
         Public Property Name() As String
@@ -29,6 +30,21 @@ Namespace VSSSCHEDULEMGR
         End Property
         Private _password As String
         Public Property Parameters() As String
+        ''' <summary>
+        ''' The program the job starts.
+        ''' </summary>
+        Public Property ApplicationName() As String
+        ''' <summary>
+        ''' The same account as AccountName, under the name the migrator's schedule settings use.
+        ''' </summary>
+        Public Property Account() As String
+            Get
+                Return AccountName
+            End Get
+            Set(ByVal value As String)
+                AccountName = value
+            End Set
+        End Property
         Public Property Comment() As String
         Public Property IdleMinutes() As Integer
         Public Property IdleDeadline() As Integer
@@ -49,6 +65,22 @@ Namespace VSSSCHEDULEMGR
 
         Public Sub SetFlags(ByVal flagList As Object, ByVal mode As Object)
             Flags = If(flagList Is Nothing, String.Empty, flagList.ToString())
+        End Sub
+
+        ''' <summary>
+        ''' The flag list and its number of flags.
+        ''' </summary>
+        Public Sub GetFlags(ByRef flagList As Object, ByRef flagCount As Object)
+            flagList = Flags
+            flagCount = Flags.Split(New Char() {"|"c}, StringSplitOptions.RemoveEmptyEntries).Length
+        End Sub
+
+        Public Sub GetTaskIdleTime(ByRef idleMinutes As Object, ByRef deadlineMinutes As Object)
+            GetOnIdle(idleMinutes, deadlineMinutes)
+        End Sub
+
+        Public Sub SetTaskIdleTime(ByVal idleMinutes As Integer, ByVal deadlineMinutes As Integer)
+            SetOnIdle(idleMinutes, deadlineMinutes)
         End Sub
 
         Public Sub GetOnIdle(ByRef idleMinutes As Object, ByRef deadlineMinutes As Object)
@@ -76,6 +108,22 @@ Namespace VSSSCHEDULEMGR
         End Function
 
         ''' <summary>
+        ''' The trigger at that index; a missing one is an error.
+        ''' </summary>
+        Public Function Schedule(ByVal index As Integer) As JobTrigger
+            Return GetTrigger(index)
+        End Function
+
+        ''' <summary>
+        ''' The trigger at that index for changing; a new one is made when there is none.
+        ''' </summary>
+        Public Function EditSchedule(ByVal index As Integer) As JobTrigger
+            Dim trigger As JobTrigger = Nothing
+            If _triggers.TryGetValue(index, trigger) Then Return trigger
+            Return NewTrigger(index)
+        End Function
+
+        ''' <summary>
         ''' The time of the last run as text; a job that never ran gives "Never".
         ''' </summary>
         Public Function LastRunTime() As String
@@ -98,6 +146,15 @@ Namespace VSSSCHEDULEMGR
             Return If(LastRun.Length = 0, Nothing, CObj(0))
         End Function
 
+        ''' <summary>
+        ''' The time of the last run and its exit code.
+        ''' </summary>
+        Public Sub GetLastRunStatus(ByRef runTime As Object, ByRef exitCode As Object)
+            runTime = LastRunTime()
+            Dim description As Object = Nothing
+            GetExitCode(exitCode, description)
+        End Sub
+
         Public Sub GetExitCode(ByRef exitCode As Object, ByRef description As Object)
             exitCode = 0
             description = String.Empty
@@ -108,6 +165,7 @@ Namespace VSSSCHEDULEMGR
                 New XAttribute("Name", Name), _
                 New XAttribute("AccountName", AccountName), _
                 New XAttribute("Parameters", Parameters), _
+                New XAttribute("ApplicationName", ApplicationName), _
                 New XAttribute("Comment", Comment), _
                 New XAttribute("Flags", Flags), _
                 New XAttribute("IdleMinutes", IdleMinutes), _
@@ -125,6 +183,7 @@ Namespace VSSSCHEDULEMGR
             Dim job As New ScheduledJob(CStr(element.Attribute("Name")))
             job.AccountName = CStr(element.Attribute("AccountName"))
             job.Parameters = CStr(element.Attribute("Parameters"))
+            job.ApplicationName = If(CStr(element.Attribute("ApplicationName")), String.Empty)
             job.Comment = CStr(element.Attribute("Comment"))
             job.Flags = CStr(element.Attribute("Flags"))
             job.IdleMinutes = CInt(element.Attribute("IdleMinutes"))

@@ -20,6 +20,8 @@ namespace Migrator.Tests
         public MigratorJobTests()
         {
             Directory.CreateDirectory(folder);
+            // Task settings read their schedule from the scheduler; its jobs stay in the test's folder.
+            Environment.SetEnvironmentVariable(VSSSCHEDULEMGR.JobScheduler.StoreVariable, folder);
             // The program opens its error log before any task runs; the engine's classes log through it.
             IErrorLogWriter writer = ErrorLog.CreateErrorLogWriter(LogFileType.Text);
             writer.ProductName = "Migrator";
@@ -31,6 +33,7 @@ namespace Migrator.Tests
         public void Dispose()
         {
             ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter);
+            Environment.SetEnvironmentVariable(VSSSCHEDULEMGR.JobScheduler.StoreVariable, null);
             Directory.Delete(folder, true);
         }
 
@@ -43,14 +46,40 @@ namespace Migrator.Tests
                 ExportTable.SourcePath + "," + ExportTable.DestinationPath + "\r\n" +
                 "http://127.0.0.1:8080/sites/a/Docs,http://127.0.0.1:8080/sites/b/Docs\r\n" +
                 "http://127.0.0.1:8080/sites/a/Tasks,http://127.0.0.1:8080/sites/b/Tasks\r\n");
-            // TaskSettings.ExportItems builds the items file this way for a batch task; TaskSettings itself can't be built
-            // here yet (its base class's schedule settings need a scheduler member that the scheduler stand-in lacks).
-            ExportItemsDataFile items = new ExportItemsDataFile(br.td(), null, false);
-            items.FileName = batchFile;
-            Assert.True(items.Read());
+            TaskSettings settings = new TaskSettings();
+            settings.TaskType = br.td();
+            settings.BatchOptions.BatchFileName = batchFile;
+            // The task settings read the batch file when its items are first asked for.
+            ExportItemsDataFile items = settings.ExportItems;
 
             Assert.Equal(2, items.ContentTable.Rows.Count);
             Assert.Equal("http://127.0.0.1:8080/sites/b/Tasks", items.ContentTable.Rows[1][ExportTable.DestinationPath]);
+        }
+
+        // Every run begins by loading its task by name, as the task monitor (042) does: what the wizard saved comes back.
+        [Fact]
+        public void SavedTaskIsLoadedBackByNameForItsRun()
+        {
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", folder);
+            try
+            {
+                TaskSettings settings = TaskSettings.CreateInstance("Lists", br.td());
+                settings.SourceSite.URL = "http://127.0.0.1:8080/sites/a";
+                settings.DestinationSite.URL = "http://127.0.0.1:8080/sites/b";
+                // Saved as the wizard saves a new task (with schedule and rules); that save makes the task's folder.
+                Assert.True(settings.Save(true, true, false));
+
+                TaskSettings loaded = TaskSettings.GetTaskLevelSetting("Lists", br.td());
+
+                Assert.Equal("Lists", loaded.TaskName);
+                Assert.Equal(br.td(), loaded.TaskType);
+                Assert.Equal("http://127.0.0.1:8080/sites/a", loaded.SourceSite.URL);
+                Assert.Equal("http://127.0.0.1:8080/sites/b", loaded.DestinationSite.URL);
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", null);
+            }
         }
 
         // The evaluation gate of the run loops: an evaluation edition whose export allowance can't be read has none left.
