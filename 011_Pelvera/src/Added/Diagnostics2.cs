@@ -62,6 +62,8 @@ namespace Pelvera.SharePoint.Core
         public static PelveraLogging::Logging.ILogWriter GetLogger() => Diagnostics2.LogHost.GetLogger();
         public static PelveraLogging::Logging.ILogWriter GetInstance() => Diagnostics2.LogHost.GetLogger();
         public static PelveraLogging::Logging.ILogWriter Instance() => Diagnostics2.LogHost.GetLogger();
+        public static void Debug(Action action) => Diagnostics2.LogHost.Trace(action);
+        public static void RunVerbose(Action action) => Diagnostics2.LogHost.Trace(action);
         public static void WriteLine(Guid correlationId, string moduleName, string methodName, params string[] messages) => Diagnostics2.LogHost.GetLogger().WriteLine(correlationId, moduleName, methodName, messages);
         public static void WriteWarning(Guid correlationId, string moduleName, string methodName, params string[] messages) => Diagnostics2.LogHost.GetLogger().WriteWarning(correlationId, moduleName, methodName, messages);
         public static void WriteError(Guid correlationId, string moduleName, string methodName, params string[] messages) => Diagnostics2.LogHost.GetLogger().WriteError(correlationId, moduleName, methodName, messages);
@@ -82,6 +84,7 @@ namespace Pelvera.SharePoint.Core
     internal static class DebugHelper
     {
         public static PelveraLogging::Logging.ILogWriter GetInstance() => Diagnostics2.LogHost.GetLogger();
+        public static void ShowMethodDebugInfo(Action action) => Diagnostics2.LogHost.Trace(action);
     }
 }
 

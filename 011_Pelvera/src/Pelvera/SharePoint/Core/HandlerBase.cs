@@ -49,7 +49,7 @@ namespace Pelvera.SharePoint.Core
             }
             else
             {
-                _handler = new CsomHandler(this);
+                _handler = new SoapHandler(this);
             }
         }
         /// <summary>
@@ -74,7 +74,7 @@ namespace Pelvera.SharePoint.Core
         {
             _parentList = spList;
             _parentWeb = spList.ParentWeb;
-            (_handler as HandlerBase<XPathNavigator>).LoadProperties(properties);
+            (_handler as IPropertyLoader<XPathNavigator>).LoadProperties(properties);
         }
         /// <summary>
         /// Initializes a new instance of the SPItemCache class.
@@ -85,7 +85,7 @@ namespace Pelvera.SharePoint.Core
         {
             _parentList = spList;
             _parentWeb = spList.ParentWeb;
-            (_handler as HandlerBase<XmlNode>).LoadProperties(properties);
+            (_handler as IPropertyLoader<XmlNode>).LoadProperties(properties);
         }
 
         #endregion Constructors 
@@ -448,7 +448,7 @@ namespace Pelvera.SharePoint.Core
         /// <returns></returns>
         public Task<Dictionary<SPFieldCache, SPFieldValue>> GetMetadataAsync(IList<SPFieldCache> fields)
         {
-            return _handler.LoadMetadataAsync(fields);
+            return _handler.GetItemPropertiesAsync(fields);
         }
         /// <summary>
         /// Instructs the system to ensure that the contents of the file are copied to the cache location.
@@ -491,7 +491,7 @@ namespace Pelvera.SharePoint.Core
             get
             {
                 // Unlike the lazy properties, this runs a new load on every read.
-                return _handler.LoadItemPropertiesXmlAsync();
+                return _handler.GetItemPropertiesXmlAsync();
             }
         }
         public string RelatedItems
@@ -626,7 +626,7 @@ namespace Pelvera.SharePoint.Core
                 }, LazyThreadSafetyMode.PublicationOnly);
                 versions = new AsyncLazy<IList<SPItemVersionCache>>(async () =>
                 {
-                    return await GetSortedVersions();
+                    return await GetVersionCollectionAsync();
                 }, LazyThreadSafetyMode.PublicationOnly); 
                 serverRelativeUrl = new AsyncLazy<string>(async () =>
                 {
@@ -642,7 +642,7 @@ namespace Pelvera.SharePoint.Core
                 }, LazyThreadSafetyMode.PublicationOnly);
                 itemProperties = new AsyncLazy<Dictionary<SPFieldCache, SPFieldValue>>(async () =>
                 {
-                    return await LoadMetadataAsync();
+                    return await GetMetadataAsync();
                 }, LazyThreadSafetyMode.PublicationOnly);
                 roleAssignmentSchemaXml = new AsyncLazy<string>(async () =>
                 {
@@ -653,11 +653,11 @@ namespace Pelvera.SharePoint.Core
                 // awaited.
                 author = new AsyncLazy<SPPrincipalCache>(async () =>
                 {
-                    return await GetSPPrincipalCacheFromId(authorId);                   
+                    return await GetPrincipalAsync(authorId);                   
                 }, LazyThreadSafetyMode.PublicationOnly);
                 editor = new AsyncLazy<SPPrincipalCache>(async () =>
                 {
-                    return await GetSPPrincipalCacheFromId(editorId);
+                    return await GetPrincipalAsync(editorId);
 
                 }, LazyThreadSafetyMode.PublicationOnly);
             }

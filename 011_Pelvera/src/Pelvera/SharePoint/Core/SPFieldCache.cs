@@ -20,7 +20,7 @@ namespace Pelvera.SharePoint.Core {
     /// <summary>
     /// Defines column structure (field) of a list.
     /// </summary>
-    public sealed class SPFieldCache {
+    public sealed partial class SPFieldCache {
 
         private string _displayName = string.Empty;
         private readonly Lazy<string> _propertyNameInitializer;

@@ -3,7 +3,7 @@ namespace Pelvera.SharePoint.Core
     /// <summary>
     /// Represents the output of a user field.
     /// </summary>
-    public class SPFieldValue
+    public partial class SPFieldValue
     {
         /// <summary>
         /// Display and raw text are the same when the field has no separate raw form.

@@ -13,7 +13,7 @@ namespace Pelvera.SharePoint.Core
 {
     public partial class SPItemCache
     {
-        private sealed partial class RestHandler : BaseHandler, IBaseActions<XPathNavigator>
+        private sealed partial class RestHandler : HandlerBase, IPropertyLoader<XPathNavigator>
         {
             internal RestHandler(SPItemCache instance) : base(instance)
             {
@@ -54,7 +54,7 @@ namespace Pelvera.SharePoint.Core
                         // A value that is not "True" or "False" (case-insensitive) makes TryParse
                         // set attachments to false. An empty or missing value leaves the previous
                         // value in place.
-                        Boolean.TryParse(attachments, out this.attachments);
+                        Boolean.TryParse(attachments, out this.hasAttachments);
                     }
 
                     this.uiVersionString = navigator.SelectSingleNode("d:OData__UIVersionString", SPClaimsContext.DefaultNamespaces).GetStringValue();
@@ -340,7 +340,7 @@ namespace Pelvera.SharePoint.Core
                 var status = false;
                 // Content is downloaded only when the source item reports a file name, so items
                 // without a file make the method return false without sending a request.
-                var fileName = (await parent.SourceItem.LoadFileAsync()).GetFileName();
+                var fileName = await parent.Name;
                 if (!string.IsNullOrEmpty(fileName))
                 {
                     this.client.Client.RemoveQuery("$orderby");
@@ -363,7 +363,7 @@ namespace Pelvera.SharePoint.Core
                     var document = await this.client.GetDocumentAsyncWithRetry($"{parent.ParentWeb.Url.TrimEnd('/')}/_api/Web/Lists(guid'{parent.ContainingList.ID}')/items({id})/folder");
                     if (document != null)
                     {
-                        return new SPFolderCache(parent.SourceItem);
+                        return new SPFolderCache(parent);
                     }
                 }
                 return null;
@@ -380,7 +380,7 @@ namespace Pelvera.SharePoint.Core
                     {
                         foreach (XPathNavigator row in document.CreateNavigator().Select("//m:properties", SPClaimsContext.DefaultNamespaces))
                         {
-                            attachments.Add(new SPAttachmentCache(parent.SourceItem, row));
+                            attachments.Add(new SPAttachmentCache(parent, row));
                         }
                     }
                 }

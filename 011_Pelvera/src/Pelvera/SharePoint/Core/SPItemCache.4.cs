@@ -21,8 +21,8 @@ namespace Pelvera.SharePoint.Core
 {
     public partial class SPItemCache
     {
-        private sealed partial class SoapHandler : Handler,
-            ICache<XmlNode>
+        private sealed partial class SoapHandler : HandlerBase,
+            IPropertyLoader<XmlNode>
         {
             #region Defines
 
@@ -142,7 +142,7 @@ namespace Pelvera.SharePoint.Core
                     var hasAttachment = document.Attributes["ows_Attachments"]?.Value;
                     // An absent or empty attachment value leaves HasAttachments untouched; any
                     // value other than "0" counts as having attachments.
-                    if (!hasAttachment.IsNullOrEmpty())
+                    if (!string.IsNullOrEmpty(hasAttachment))
                     {
                         HasAttachments = hasAttachment != '0'.ToString(CultureInfo.InvariantCulture);
                     }
@@ -185,7 +185,7 @@ namespace Pelvera.SharePoint.Core
                     // single query.
                     using (var context = Client.CreateClientContext(Item.ParentWeb.Url))
                     {
-                        var item = context.Web.Lists.GetById(Item.ParentList.ID).GetItemById(Item.ID);
+                        var item = context.Web.Lists.GetById(Item.ContainingList.ID).GetItemById(Item.ID);
                         context.Load(item, m => m.HasUniqueRoleAssignments);
                         await context.ExecuteQueryAsync();
                         isAssigned = item.HasUniqueRoleAssignments;
@@ -197,8 +197,8 @@ namespace Pelvera.SharePoint.Core
                         .WriteError(Guid.Empty,
                             nameof(SPItemCache) + '.' + nameof(SoapHandler),
                             nameof(DoesHaveUniquePermissionsAsync),
-                            Item.ListWeb.Url,
-                            Item.ParentList.ID.ToString(),
+                            Item.ParentWeb.Url,
+                            Item.ContainingList.ID.ToString(),
                             Item.ID,
                             e.Message);
                 }
@@ -305,6 +305,7 @@ namespace Pelvera.SharePoint.Core
             #endregion
         }
 
+#if OTHER_VERSION // repeat of RestHandler members built from SPItemCache.2.cs
         private sealed partial class RestHandler : Handler,
             ICache<XPathNavigator>
         {
@@ -431,5 +432,6 @@ namespace Pelvera.SharePoint.Core
 
             #endregion
         }
+#endif
     }
 }

@@ -29,14 +29,14 @@ namespace Pelvera.SharePoint.Core
         /// <summary>
         /// Uses the SharePoint Soap services to access information
         /// </summary>
-        private sealed partial class SoapHandler : SPItemCache.ItemHandler, SPItemCache.IItemHandler<System.Xml.XmlNode>
+        private sealed partial class SoapHandler : HandlerBase, IPropertyLoader<System.Xml.XmlNode>
         {
             /// <summary>
             /// Retrieves all the version information for the VisibleItem
             /// </summary>
             /// <param name="action"></param>
             /// <returns></returns>
-            public override async Task GetVersionsAsync(Func<SPItemVersionCache, Task<bool>> action)
+            protected internal override async Task GetVersionsAsync(Func<SPItemVersionCache, Task<bool>> action)
             {
                 try
                 {
@@ -149,7 +149,7 @@ namespace Pelvera.SharePoint.Core
             /// </summary>
             /// <param name="fields"></param>
             /// <returns></returns>
-            public override async Task<System.Collections.Generic.Dictionary<SPFieldCache, SPFieldValue>> GetMetadataAsync(System.Collections.Generic.IList<SPFieldCache> fields)
+            protected override async Task<System.Collections.Generic.Dictionary<SPFieldCache, SPFieldValue>> GetMetadataAsync(System.Collections.Generic.IList<SPFieldCache> fields)
             {
                 // On any failure the dictionary comes back holding whatever was loaded before the
                 // exception, possibly nothing. The method never throws.
@@ -170,7 +170,7 @@ namespace Pelvera.SharePoint.Core
                         System.Collections.Generic.List<string> builtinFieldInternalNames = new System.Collections.Generic.List<string>() { "ID", "LinkFilename", "FileRef", "Title", "ContentTypeId", "ContentType", "Created", "Modified", "Author", "Editor", "_ModerationStatus", "_UIVersionString", "UniqueId", "_UIVersion", "FSObjType" };
                         // Document libraries expose a file size column, and other lists expose an
                         // attachments flag instead, so only one of the two is requested.
-                        builtinFieldInternalNames.Add(soapItem.containingList.BaseType == SPBaseType.DocumentLibrary ? "File_x0020_Size" : "Attachments");
+                        builtinFieldInternalNames.Add(soapItem.ContainingList.BaseType == SPBaseType.DocumentLibrary ? "File_x0020_Size" : "Attachments");
 
                         /// Retrieve internal builtin fields first to start off right
                         System.Collections.Generic.List<SPFieldCache> builtinFields = fields.Where(e => builtinFieldInternalNames.Exists(f => f.Equals(e.InternalName, StringComparison.InvariantCultureIgnoreCase))).ToList();
@@ -271,7 +271,7 @@ namespace Pelvera.SharePoint.Core
             ///  2. get folder object.
             /// </summary>
             /// <returns></returns>
-            public override async Task<SPFolderCache> AsFolder()
+            protected internal override async Task<SPFolderCache> AsFolder()
             {
                 try
                 {
@@ -292,7 +292,7 @@ namespace Pelvera.SharePoint.Core
             /// Asynchronously retrieve the attachment collection of the containing list
             /// </summary>
             /// <returns></returns>
-            public override async Task<System.Collections.Generic.IList<SPAttachmentCache>> GetAttachmentsAsync()
+            protected override async Task<System.Collections.Generic.IList<SPAttachmentCache>> GetAttachmentsAsync()
             {
                 System.Collections.Generic.List<SPAttachmentCache> attachmentCaches = new System.Collections.Generic.List<SPAttachmentCache>();
                 try

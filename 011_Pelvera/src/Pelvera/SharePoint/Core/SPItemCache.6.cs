@@ -12,9 +12,9 @@ namespace Pelvera.SharePoint.Core
 {
     public partial class SPItemCache
     {
-        private sealed partial class SoapHandler : ItemHandler, IStrategy<XmlNode>
+        private sealed partial class SoapHandler : HandlerBase, IPropertyLoader<XmlNode>
         {
-            public async Task<string> GetItemPropertiesXmlAsync(IList<SPFieldCache> fields)
+            protected override async Task<string> GetItemPropertiesXmlAsync(IList<SPFieldCache> fields)
             {
                 try
                 {

@@ -14,7 +14,8 @@ namespace Pelvera.SharePoint.Core
     {
         public enum FeatureSupported
         {
-            CopyToStream
+            CopyToStream,
+            GetSharingInformation
         }
 
         private interface IPropertyLoader<T> where T : class
@@ -84,7 +85,7 @@ namespace Pelvera.SharePoint.Core
 
                                 // Last_x0020_Modified and Created_x0020_Date are handled as dates
                                 // by name, whatever FieldTypeKind the matching field reports.
-                                bool flag = string.Equals(fieldInternalName, "Last_x0020_Modified", StringComparison.InvariantCultureIgnoreCase) || string.Equals(fieldInternalName, "Created_x0020_Date", StringComparison.InvariantCultureIgnoreCase) || @field.FieldTypeKind == FieldType.DateTime;
+                                bool flag = string.Equals(fieldInternalName, "Last_x0020_Modified", StringComparison.InvariantCultureIgnoreCase) || string.Equals(fieldInternalName, "Created_x0020_Date", StringComparison.InvariantCultureIgnoreCase) || @field.FieldTypeKind == (int)FieldType.DateTime;
                                 if (flag)
                                 {
                                     try
@@ -124,7 +125,7 @@ namespace Pelvera.SharePoint.Core
                                     continue;
                                 }
 
-                                if (@field.FieldTypeKind == FieldType.Boolean)
+                                if (@field.FieldTypeKind == (int)FieldType.Boolean)
                                 {
                                     if (!string.IsNullOrEmpty(exposedValue))
                                     {
@@ -153,7 +154,7 @@ namespace Pelvera.SharePoint.Core
                                     }
                                     else
                                     {
-                                        if (@field.FieldTypeKind == FieldType.WorkflowStatus || @field.FieldTypeKind == FieldType.ModStat)
+                                        if (@field.FieldTypeKind == (int)FieldType.WorkflowStatus || @field.FieldTypeKind == (int)FieldType.ModStat)
                                         {
                                             int num = 0;
                                             // An unparsable status leaves num at 0, so it shows
@@ -184,7 +185,7 @@ namespace Pelvera.SharePoint.Core
                                             }
                                         }
 
-                                        if (@field.FieldType == @"User" || @field.FieldTypeKind == FieldType.User)
+                                        if (@field.FieldType == @"User" || @field.FieldTypeKind == (int)FieldType.User)
                                         {
                                             try
                                             {
@@ -382,7 +383,7 @@ namespace Pelvera.SharePoint.Core
                                             }
                                             fieldWithValues.Add(@field, new SPFieldValue(displayValue, exposedValue));
                                         }
-                                        else if (@field.FieldType == @"Currency" || @field.FieldTypeKind == FieldType.Currency)
+                                        else if (@field.FieldType == @"Currency" || @field.FieldTypeKind == (int)FieldType.Currency)
                                         {
                                             string currencySymbol = string.Empty;
                                             string currencySymbol2 = string.Empty;

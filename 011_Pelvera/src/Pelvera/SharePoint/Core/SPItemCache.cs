@@ -16,14 +16,14 @@ namespace Pelvera.SharePoint.Core
 
     public partial class SPItemCache
     {
-        private sealed partial class SearchResultItemHandler : ItemHandlerBase, ICustomEnumerable<XPathNavigator>
+        private sealed partial class SearchResultItemHandler
         {
             private XPathNavigator _listItemCollection;
             private readonly AsyncLazy<bool> _structuredQueryMode;
             private readonly Dictionary<SPFieldCache, string> _selectedFields;
         }
 
-        private abstract partial class ItemHandlerBase
+        private abstract partial class HandlerBase
         {
             /// <summary>
             /// Walks the item's version history one field at a time and hands each version's value

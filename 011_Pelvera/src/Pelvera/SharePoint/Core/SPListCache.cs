@@ -19,7 +19,7 @@ namespace Pelvera.SharePoint.Core
     /// reading any list property, because every property getter dereferences a navigator that only
     /// MountAsync assigns.
     /// </summary>
-    public class SPListCache : IListSettings
+    public partial class SPListCache : IListSettings
     {
         private readonly AsyncLazy<bool> _uniquePermissionInitializer;
         private XPathNavigator _listPropertiesNavigator;

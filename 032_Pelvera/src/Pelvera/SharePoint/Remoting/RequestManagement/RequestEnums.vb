@@ -108,7 +108,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Saml
         Web
         WindowIntegrated
-        NONE
+        None
         ForefrontIdentityManager
         OnlineWebApplicationProxy
         S2SPolicy
@@ -126,6 +126,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         OnlineSingleSignOn
         OnlineMultiFactor
         Online
+        OAuth2
     End Enum
 
     Public Enum RemoteObjectType
