@@ -15,7 +15,7 @@ namespace App.ExportFilters
     /// Holds the manifest rows in a DataTable, loads them through SheetImporter, and writes them
     /// back as delimited UTF-16 text.
     /// </summary>
-    public class ItemSource : IPagedSheetReader, ISheetReader
+    public partial class ItemSource : IPagedSheetReader, ISheetReader
     {
         #region NestedClasses
 

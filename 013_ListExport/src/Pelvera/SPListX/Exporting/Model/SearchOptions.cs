@@ -17,7 +17,11 @@ namespace Pelvera.SPListX.Exporting.Model
 
             BatchFile,
 
-            BrowseMode
+            BrowseMode,
+
+            BrowseFolder,
+
+            ByID
 
         }
 

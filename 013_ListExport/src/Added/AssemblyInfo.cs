@@ -1,0 +1,4 @@
+using System.Runtime.CompilerServices;
+
+[assembly: InternalsVisibleTo("Pelvera.SPListX.ExportTasks")]
+[assembly: InternalsVisibleTo("ListExporter.Tests")]

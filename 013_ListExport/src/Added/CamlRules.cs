@@ -1,0 +1,122 @@
+// Missing CAML query nodes that CamlRuleBuilder composes (RuleExpression: one comparison on a field;
+// RuleGroup: And/Or of two or more rules; CompositeRule: the result of a group). C0xxtZ() gives the node's
+// CAML text, which the builder wraps in its Where element. The builder hands one kind where the other is
+// declared, so each converts to the other.
+using System.Text;
+using System.Web;
+
+namespace App.ExportFilters
+{
+    public class CompositeRule
+    {
+        private readonly string caml;
+
+        public CompositeRule(string caml)
+        {
+            this.caml = caml ?? string.Empty;
+        }
+
+        /// <summary>The CAML text of the node.</summary>
+        public string C0xxtZ()
+        {
+            return caml;
+        }
+
+        public override string ToString()
+        {
+            return caml;
+        }
+
+        public static implicit operator RuleExpression(CompositeRule rule)
+        {
+            return rule == null ? null : new RuleExpression(rule.caml);
+        }
+    }
+
+    public class RuleExpression
+    {
+        private readonly string caml;
+
+        public RuleExpression(string caml)
+        {
+            this.caml = caml ?? string.Empty;
+        }
+
+        public string C0xxtZ()
+        {
+            return caml;
+        }
+
+        public override string ToString()
+        {
+            return caml;
+        }
+
+        public static implicit operator CompositeRule(RuleExpression rule)
+        {
+            return rule == null ? null : new CompositeRule(rule.caml);
+        }
+
+        private static RuleExpression Compare(string op, string fieldName, string fieldType, string value)
+        {
+            var sb = new StringBuilder();
+            sb.Append('<').Append(op).Append('>');
+            sb.Append("<FieldRef Name=\"").Append(HttpUtility.HtmlAttributeEncode(fieldName)).Append("\" />");
+            sb.Append("<Value Type=\"").Append(HttpUtility.HtmlAttributeEncode(string.IsNullOrEmpty(fieldType) ? "Text" : fieldType)).Append("\">");
+            sb.Append(value);
+            sb.Append("</Value></").Append(op).Append('>');
+            return new RuleExpression(sb.ToString());
+        }
+
+        private static RuleExpression Unary(string op, string fieldName)
+        {
+            return new RuleExpression("<" + op + "><FieldRef Name=\"" + HttpUtility.HtmlAttributeEncode(fieldName) + "\" /></" + op + ">");
+        }
+
+        /// <summary>Equal.</summary>
+        public static RuleExpression xTK6ZZ(string fieldName, string fieldType, string value) { return Compare("Eq", fieldName, fieldType, value); }
+        /// <summary>Less than.</summary>
+        public static RuleExpression xufd7Z(string fieldName, string fieldType, string value) { return Compare("Lt", fieldName, fieldType, value); }
+        /// <summary>Greater than.</summary>
+        public static RuleExpression xufCyZ(string fieldName, string fieldType, string value) { return Compare("Gt", fieldName, fieldType, value); }
+        /// <summary>Less than or equal (upper bound of a date range).</summary>
+        public static RuleExpression bq(string fieldName, string fieldType, string value) { return Compare("Leq", fieldName, fieldType, value); }
+        /// <summary>Greater than or equal (lower bound of a date range).</summary>
+        public static RuleExpression bp(string fieldName, string fieldType, string value) { return Compare("Geq", fieldName, fieldType, value); }
+        /// <summary>Not equal.</summary>
+        public static RuleExpression bo(string fieldName, string fieldType, string value) { return Compare("Neq", fieldName, fieldType, value); }
+        /// <summary>Contains.</summary>
+        public static RuleExpression Qs5LUZ(string fieldName, string fieldType, string value) { return Compare("Contains", fieldName, fieldType, value); }
+        /// <summary>Begins with.</summary>
+        public static RuleExpression bs(string fieldName, string fieldType, string value) { return Compare("BeginsWith", fieldName, fieldType, value); }
+        /// <summary>Is null.</summary>
+        public static RuleExpression br(string fieldName) { return Unary("IsNull", fieldName); }
+        /// <summary>Is not null.</summary>
+        public static RuleExpression fR0Fw(string fieldName) { return Unary("IsNotNull", fieldName); }
+    }
+
+    public static class RuleGroup
+    {
+        private static CompositeRule Join(string op, CompositeRule[] rules)
+        {
+            // CAML joins take two operands: more are nested from the left.
+            string caml = rules[0] == null ? string.Empty : rules[0].C0xxtZ();
+            for (int i = 1; i < rules.Length; i++)
+            {
+                string next = rules[i] == null ? string.Empty : rules[i].C0xxtZ();
+                caml = caml.Length == 0 ? next : "<" + op + ">" + caml + next + "</" + op + ">";
+            }
+            return new CompositeRule(caml);
+        }
+
+        /// <summary>And.</summary>
+        public static CompositeRule bz(CompositeRule[] rules) { return Join("And", rules); }
+        /// <summary>Or.</summary>
+        public static CompositeRule xTt9XZ(CompositeRule[] rules) { return Join("Or", rules); }
+    }
+
+    public partial class CamlRuleBuilder
+    {
+        private static __n9571a7e38acef1757c493517.ListNode ppyWz;
+    }
+}

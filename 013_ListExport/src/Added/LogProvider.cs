@@ -1,0 +1,19 @@
+// Missing log entry point of the list exporter (Diagnostics.LogProvider): hands on to the product's error log (017).
+using Pelvera.Windows.Application.Logging;
+
+namespace Diagnostics
+{
+    public sealed class LogProvider
+    {
+        private static readonly LogProvider instance = new LogProvider();
+
+        public static LogProvider GetInstance() { return instance; }
+        public static LogProvider eWkNW() { return instance; }
+
+        public bool WriteToLog(string moduleName, string functionName, params object[] messages)
+        {
+            var writer = ErrorLog.ActiveErrorLogWriter;
+            return writer != null && writer.WriteToLog(moduleName, functionName, messages);
+        }
+    }
+}

@@ -1,0 +1,74 @@
+using System.Collections.Generic;
+using App.ExportFilters;
+using Pelvera.SharePoint.Remoting;
+using Pelvera.SPListX.Exporting.Model;
+using Xunit;
+using StringTable = ListExport.StringTable;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace ListExporter.Tests
+{
+    /// <summary>
+    /// Job 2: a list's items exported with a CAML filter rule. The task's item rules are turned into the CAML
+    /// query by the exporter's rule builder against the list's own columns (read through the remote object
+    /// model), and the query is run on the list.
+    /// </summary>
+    public class FilterRuleTests : IClassFixture<StandInSite>
+    {
+        private readonly StandInSite site;
+
+        public FilterRuleTests(StandInSite site)
+        {
+            this.site = site;
+        }
+
+        /// <summary>A rule as the task wizard saves it: the field between its delimiters, then the operator.</summary>
+        private static ExportRules Rule(string field, string operatorText)
+        {
+            string rule = StringTable.о() + field + StringTable.ReadStringAt114Len2() + " " + operatorText;
+            return new ExportRules(rule, rule);
+        }
+
+        private string BuildQuery(List<ExportRules> rules, out bool skipped)
+        {
+            string fileUrl = "";
+            SPWeb web = site.CreateManager().Connect(site.SiteUrl, ref fileUrl, null);
+            SPList list = web.Lists[StandInSite.ListTitle];
+            var columns = new __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b(list.Fields);
+            string query = string.Empty;
+            skipped = false;
+            CamlRuleBuilder.ApplyRules(rules, ref query, columns, ref skipped);
+            return query;
+        }
+
+        [Fact]
+        public void ItemRule_SelectsOnlyTheItemsThatMatchIt()
+        {
+            var settings = new TaskSettings();
+            settings.ItemMetadataRules.Add(Rule("DueDate", StringTable.б()));
+
+            string query = BuildQuery(settings.ItemMetadataRules, out bool skipped);
+
+            // The builder wraps the condition in two hidden strings of its table (the Where element); the
+            // condition between them is run on the list inside a plain Where.
+            string open = StringTable.ReadStringAt2488Len14(), close = StringTable.ReadStringAt2600Len16();
+            Assert.False(skipped);
+            Assert.StartsWith(open, query);
+            Assert.EndsWith(close, query);
+            string condition = query.Substring(open.Length, query.Length - open.Length - close.Length);
+            Assert.Contains("\"DueDate\"", condition);
+            Assert.Equal(new[] { "Prepare budget" }, site.QueryTitles(StandInSite.ListTitle, "<Where>" + condition + "</Where>"));
+        }
+
+        [Fact]
+        public void RuleOnAFieldTheListDoesNotHave_GivesNoFieldReference()
+        {
+            var rules = new List<ExportRules> { Rule("NoSuchColumn", StringTable.б()) };
+
+            string query = BuildQuery(rules, out bool skipped);
+
+            Assert.DoesNotContain("NoSuchColumn", query);
+        }
+    }
+}
