@@ -11,6 +11,26 @@ namespace DocKIT.Tests
     public class FormulaTests
     {
         [Fact]
+        public void FormulaIsBuiltInTheEditorWithTheCaretInsideTheLastOpenBracket()
+        {
+            using (new DataRoot())
+            using (FormulaEditor editor = new FormulaEditor())
+            {
+                // A bare "=" puts the caret after it; each function lands inside the last open bracket.
+                Assert.Equal("=", editor.Text);
+                editor.PositionCaret();
+                editor.InsertFunction("Left");
+                editor.InsertFunction("LTrim");
+                Assert.Equal("=Left(LTrim())", editor.Text);
+
+                editor.Text = "=Left(LTrim(\"Title.[MetadataFile]\"),2)";
+                editor.PositionCaret();
+                editor.InsertText("X");
+                Assert.Equal("=Left(LTrim(X\"Title.[MetadataFile]\"),2)", editor.Text);
+            }
+        }
+
+        [Fact]
         public void FormulaIsTokenizedAndItsFunctionSettingsKeptWithTheTemplate()
         {
             using (new DataRoot())
