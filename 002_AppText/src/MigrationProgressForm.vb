@@ -31,7 +31,7 @@ Partial Public Class MigrationProgressForm
             Me._taskEvents = Me._taskRunner.TaskRunnerEventSource
         Else
             Me._taskRunner = New MigrationRunners.MigrationTaskRunner(Startup._taskName, Startup._taskTitle, Startup._userName, CType(Startup._authMode, Integer), _
-                Startup._credentials, False, Startup._isSuppressed, Startup._isScheduled)
+                Startup._credentials, False, Startup._isSuppressed, Startup._taskAlreadyRunning)
             Me._taskEvents = Me._taskRunner.TaskRunnerEventSource
         End If
 

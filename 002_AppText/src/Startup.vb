@@ -284,7 +284,7 @@ Module Startup
         ' Any exception gives False, and Main then exits without a log.
         Dim bLogSuccess As Boolean = False
         Try
-            dLog = ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.File)
+            dLog = ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
             dLog.ProductName = Product.ShortName
             dLog.ProductLongName = Product.FullName
             dLog.ProductVersion = Product.Version
@@ -327,7 +327,7 @@ Module Startup
         ' Fields are not zero-padded, so the name length varies with the time.
         Dim logFileName As String
         'formatting the current date to fit it to log file name
-        logFileName = Month(dtNow) & StringTable.TextAt1976x2() & Day(dtNow) & StringTable.TextAt1976x2() & Year(dtNow)
+        logFileName = Month(dtNow) & StringTable.TextAt1976x2() & DateAndTime.Day(dtNow) & StringTable.TextAt1976x2() & Year(dtNow)
         logFileName = logFileName & StringTable.TextAt40x2() & Hour(dtNow) & StringTable.TextAt72x2() & _
                     Minute(dtNow) & StringTable.TextAt72x2() & Second(dtNow)
         Return logFileName
@@ -440,7 +440,7 @@ Module Startup
             _recordTime = Date.Now
             _lastError = strLine
             Using objTrackRunHistory As New Pelvera.DocKIT.TaskHistoryBase(_taskName, _taskTitle, Path.Combine(_logFolder, StringTable.TextAt1536x30()))
-                Dim dtbRunHistory As DataTable = objTrackRunHistory.GetTable()
+                Dim dtbRunHistory As DataTable = objTrackRunHistory.TaskHistoryTable
                 If Not dtbRunHistory Is Nothing Then
                     ' Rows.Find with a key array needs the table's primary key to be task name
                     ' plus start time; every call in one run therefore updates the same row
@@ -476,7 +476,7 @@ Module Startup
 
                     ' Save failures are caught and logged, never rethrown, so history problems do
                     ' not stop the run.
-                    objTrackRunHistory.UpdateTable()
+                    objTrackRunHistory.SaveHistory()
                 End If
                 dtbRunHistory = Nothing
             End Using

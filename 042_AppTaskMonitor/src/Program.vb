@@ -43,6 +43,7 @@ Module AppBootstrap
     Friend SingleInstanceGate As New Semaphore(1, 1, StringTable.SemaphoreNameText())
     Friend IsVerbose As Boolean = False
     Friend ReservedLabel As String = ""
+    Private _Logger As IErrorLogWriter
 
     <STAThread()> _
     Public Sub Main()
@@ -132,7 +133,7 @@ Module AppBootstrap
                     ' logged.
                     If Directory.Exists(SettingsStore.GetProxyFolder()) AndAlso File.Exists(SettingsStore.GetProxyFolder() & StringTable.ProxyFileText()) Then
                         prxSettings = SettingsDeserializer(Of HttpProxySettings).Deserialize(SettingsStore.GetProxyFolder() & StringTable.ProxyFileText())
-                        WebRequest.DefaultWebProxy = prxSettings.CreateHttpProxy()
+                        WebRequest.DefaultWebProxy = prxSettings.GetWebProxy()
                     Else
                         WebRequest.DefaultWebProxy.Credentials = CredentialCache.DefaultNetworkCredentials
                     End If
@@ -141,11 +142,11 @@ Module AppBootstrap
                     WebRequest.DefaultWebProxy.Credentials = CredentialCache.DefaultNetworkCredentials
                 End Try
 
-                ScheduleTaskSettings.LoadFromFile(Application.StartupPath & StringTable.ScheduleFileText())
+                Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.ScheduleTaskRunnerAbsolutePath = Application.StartupPath & StringTable.ScheduleFileText()
                 ' A scheduled task with stored credentials runs under the process's own Windows
                 ' identity for both sites, and the history records the current account name for
                 ' each.
-                If ScheduleTaskSettings.IsScheduleEnabled(TaskName, True) AndAlso ScheduleTaskSettings.IsCredentialsSet(TaskName) Then
+                If Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsTaskExists(TaskName, True) AndAlso Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsTaskRunning(TaskName) Then
                     TaskNeedsToBerun = True
                     IsScheduledRun = True
                     SourceUserName = Environment.UserDomainName & StringTable.TextAt970Len2() & Environment.UserName
@@ -431,7 +432,7 @@ Module AppBootstrap
         Try
             ' Any failure while creating or configuring the logger returns False, and Main then
             ' exits without logging.
-            _Logger = LoggerFactory.CreateLogger(LogFileType.TAR)
+            _Logger = LoggerFactory.CreateLogger(LogFileType.Text)
             _Logger.ProductName = AppInfo.ProductName
             _Logger.ProductLongName = AppInfo.ProductLongName
             _Logger.ProductVersion = AppInfo.ProductVersion
@@ -466,7 +467,7 @@ Module AppBootstrap
         ' Parts are not zero-padded, and the hour runs from 0 to 23. For month 7, day 3 and
         ' 09:05:07, the parts are "7", "3", "9", "5" and "7", joined with the StringTable
         ' separators.
-        DTstring = CType(Month(DT), String) + StringTable.TextAt3750Len2() + CType(Day(DT), String) + StringTable.TextAt3750Len2() + CType(Year(DT), String)
+        DTstring = CType(Month(DT), String) + StringTable.TextAt3750Len2() + CType(DateAndTime.Day(DT), String) + StringTable.TextAt3750Len2() + CType(Year(DT), String)
         DTstring = DTstring + StringTable.TextAt26Len2() + CType(Hour(DT), String) + StringTable.TimeSeparatorText() + CType(Minute(DT), String) + StringTable.TimeSeparatorText() + CType(Second(DT), String)
         Return DTstring
     End Function
@@ -600,7 +601,7 @@ Module AppBootstrap
                 RetryParentNode = settings.retry.ParentNode
             End If
             Using taskhistory As New TaskHistoryBase(TaskName, TaskKind, Path.Combine(OutputFolder, StringTable.TextAt2814Len30()))
-                TaskHistoryDatatable = taskhistory.GetLogTable()
+                TaskHistoryDatatable = taskhistory.TaskHistoryTable
                 If Not TaskHistoryDatatable Is Nothing Then
                     ' The row is keyed by TaskName and StartTime, and StartTime is fixed once per
                     ' run, so repeated calls during one run update a single row instead of adding
@@ -614,7 +615,7 @@ Module AppBootstrap
                     Else
                         TaskHistoryRow.ItemArray = New Object() {TaskName, TaskKind, StartTime, LastRunTime, LastError, SourceUserName, DestinationUserName, isScheduleEnabled, True, OutputFolder, RetryParentNode}
                     End If
-                    taskhistory.SaveLogTable()
+                    taskhistory.SaveHistory()
                 End If
 
                 TaskHistoryDatatable = Nothing

@@ -26,7 +26,7 @@ Namespace Launcher
 
         <Global.System.Diagnostics.DebuggerStepThrough()> _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = My.Forms.Window
+            Me.MainForm = My.Forms.ProgressForm
         End Sub
 
         Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
@@ -64,9 +64,9 @@ Namespace Launcher
                     ' user's network credentials.
                     If Directory.Exists(WebSsoOptionFileAccessLayer.GetInstallationPath()) AndAlso _
                         File.Exists(WebSsoOptionFileAccessLayer.GetInstallationPath() & ResourceTable.Ύ()) Then
-                        Dim objHttpProxySettings As HttpProxySettings = XPlicaXmlSerialization(Of HttpProxySettings).ReadXML(WebSsoOptionFileAccessLayer.GetInstallationPath() & ResourceTable.Ύ())
+                        Dim objHttpProxySettings As HttpProxySettings = XmlSerializationManager(Of HttpProxySettings).Deserialize(WebSsoOptionFileAccessLayer.GetInstallationPath() & ResourceTable.Ύ())
                         Net.WebRequest.DefaultWebProxy =
-                        CType(objHttpProxySettings.CreateProxyObject(), Net.IWebProxy)
+                        CType(objHttpProxySettings.GetWebProxy(), Net.IWebProxy)
                     Else
                         System.Net.WebRequest.DefaultWebProxy.Credentials = System.Net.CredentialCache.DefaultNetworkCredentials
                     End If
@@ -110,9 +110,9 @@ Namespace Launcher
             ' When version info cannot be read, four empty strings are passed so the product
             ' fields are still set.
             If objFileVersionInfo IsNot Nothing Then
-                MVAtg.Ck8dyZ(objFileVersionInfo)
+                Pelvera.Windows.Application.Usage.Product.InitializeProductInfo(objFileVersionInfo)
             Else
-                MVAtg.Ck8dyZ("", "", "", "")
+                Pelvera.Windows.Application.Usage.Product.InitializeProductInfo("", "", "", "")
             End If
 
         End Sub
@@ -125,11 +125,11 @@ Namespace Launcher
             Dim blnIsSucceeded As Boolean = False
             Try
 
-                DUpVVZ = eWkNW.gCGWn9(LogFileType.Old)
+                DUpVVZ = ErrorLog.CreateErrorLogWriter(LogFileType.Text)
 
-                DUpVVZ.ProductName = MVAtg.n9090e6adfb0626e20f62d7f8
-                DUpVVZ.ProductLongName = MVAtg.n916d691d74f90fc86ff9e9d6
-                DUpVVZ.ProductVersion = MVAtg.n3a9d30d71267b2f6abe30b4b
+                DUpVVZ.ProductName = Pelvera.Windows.Application.Usage.Product.ShortName
+                DUpVVZ.ProductLongName = Pelvera.Windows.Application.Usage.Product.FullName
+                DUpVVZ.ProductVersion = Pelvera.Windows.Application.Usage.Product.Version
 
                 DUpVVZ.GatewaySignalName = ResourceTable.Ί()
                 DUpVVZ.EnableSignaling = True
@@ -160,7 +160,7 @@ Namespace Launcher
                     Host = Nothing
                 End If
 
-                eWkNW.MxKNos(DUpVVZ)
+                ErrorLog.CloseErrorLogWriter(DUpVVZ)
             Catch ex As Exception
 
             End Try

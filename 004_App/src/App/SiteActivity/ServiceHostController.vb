@@ -7,7 +7,7 @@ Namespace App.SiteActivity
 
         Private objServiceHost As ServiceHost
 
-        Private objXPlicaClient As New x19f9Z
+        Private objXPlicaClient As New SiteActivityService
 
         ''' <summary>
         ''' Errors are logged rather than rethrown. Startup then carries on without a working host.
@@ -21,7 +21,7 @@ Namespace App.SiteActivity
                 ' Passing an object makes it a singleton. WCF requires that the service type be
                 ' marked InstanceContextMode.Single.
                 objServiceHost = New ServiceHost(objXPlicaClient, New Uri() {New Uri(strBaseAddress)})
-                objServiceHost.AddServiceEndpoint(GetType(Pelvera.SharePoint.Remoting.TMLq6), New NetNamedPipeBinding(NetNamedPipeSecurityMode.None), ResourceTable.LoadTextAt734())
+                objServiceHost.AddServiceEndpoint(GetType(ISiteActivityService), New NetNamedPipeBinding(NetNamedPipeSecurityMode.None), ResourceTable.LoadTextAt734())
                 objServiceHost.Open()
                 eWkNW.WriteToLog(ResourceTable.LoadTextAt814(), ResourceTable.LoadTextAt1274(), ResourceTable.LoadTextAt1206())
             Catch ex As Exception

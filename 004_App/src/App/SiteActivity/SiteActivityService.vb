@@ -203,11 +203,11 @@ Public Class SiteActivityService
     End Function
 
     ''' <summary>
-    ''' Decrypted on every call; nothing is cached.
+    ''' Encrypted anew on every call, as part 007's twin (ConnectionKeyProvider) does; nothing is cached.
     ''' </summary>
     Private Class KeyResolver
         Friend Shared Function ResolveKey() As String
-            Return StringCipher.Decrypt(ResourceTable.LoadTextAt512(), ResourceTable.LoadTextAt342(), ResourceTable.LoadTextAt1280(), DefaultIterations, ResourceTable.LoadTextAt1044(), 256)
+            Return Pelvera.Windows.Application.Text.Cryptographer.AesEncrypt(ResourceTable.LoadTextAt512(), ResourceTable.LoadTextAt342(), ResourceTable.LoadTextAt1280(), DefaultIterations, ResourceTable.LoadTextAt1044(), 256)
         End Function
     End Class
 
