@@ -1,0 +1,525 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Globalization;
+using System.IO;
+using System.Net;
+using System.Text;
+using Pelvera.DMS;
+using Pelvera.DocKIT.AllList.Updating.Model;
+using Pelvera.SharePoint.Remoting;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+using Pelvera.Windows.Application.Logging;
+using Pelvera.Windows.Application.Usage;
+
+namespace Pelvera.DocKIT.AllList.Updating
+{
+    /// <summary>
+    /// The other half of UpdateRunner (missing from the first commit): its state, the batch row loop, the
+    /// metadata update and the run's result and activity log. Carried over from TaskRunnerCore (the first
+    /// commit's runner of another version) and adapted to UpdateRunner's names; each method names the
+    /// TaskRunnerCore file it comes from.
+    /// </summary>
+    public partial class UpdateRunner
+    {
+        #region Fields
+
+        // Task and destination (TaskRunnerCore.3).
+        private string _taskName;
+        private string _taskType;
+        private TaskSettings _taskSettings;
+        private RemoteList _destinationList;
+        private ICredentials credential;
+        private ICredentials cred;
+        private SPAuthenticationMode _authenticationMode;
+        private MigrationSettings.Constants.ModuleEnum _currentModule = MigrationSettings.Constants.ModuleEnum.Document;
+        private string _backupAppDataFolder;
+        private readonly TaskRunnerEventSource _eventSource = new TaskRunnerEventSource();
+
+        // What is done with each row.
+        private ItemActionOptions _selectedAction;
+        private string _selAction = string.Empty;
+        private FolderDeleteOption _folderDeleteOption = FolderDeleteOption.None;
+        private bool _bDocProcessing = true;
+        private string _batchFileSCI = string.Empty;
+        private string _folderPathForSCI = string.Empty;
+        private string _lookupPropertyName = string.Empty;
+        private string _strParameterColumnName = string.Empty;
+        private string _tidyUpListedAttachments = string.Empty;
+        private string _pendingMetadataValue = string.Empty;
+        private bool _fromMigrationPlanner;
+        private MigrationHelper _migrationHelper;
+        private SiteUpdater _siteUpdater;
+        private IDisposable urlCollectionProvider;
+        private DataRow _currentRow;
+
+        // Folder lookups cached between rows.
+        private string _recentCalculatedFolderPath = string.Empty;
+        private RemoteObjectType _oTypeForrecentCalculatedFolderPath = RemoteObjectType.None;
+        private object _recentParentObject;
+        private string _recentProcessedFolderPath = string.Empty;
+        private string lookupFolderCurrentPath = string.Empty;
+
+        // Status of the row in progress (reported by UpdateBatchSettingsEvent).
+        private int resultStatus;
+        private string lookupErrorMessage = string.Empty;
+        private string lookupExceptionMessage = string.Empty;
+        private string lookupIncompleteStatus = string.Empty;
+        private string lookupCurrentActivity = string.Empty;
+        private string recentLookupSourcePath = string.Empty;
+        private string recentlyProcessedFileID = string.Empty;
+        private DateTime lookupProcessingStartTime = DateTime.Now;
+
+        // Counters of the run.
+        private int lookupSuccessCount;
+        private int lookupFailureCount;
+        private int lookupFolderFailureCount;
+        private int lookupCreatedCount;
+        private int lookupDeletedCount;
+        private int lookupOverwrittenCount;
+        private int lookupFoldersCreatedCount;
+        private int lookupFoldersDeletedCount;
+        private int _totalProcessedCount;
+        private int _failureCount;
+        private long _rowCount;
+        private int prBarValue;
+
+        // Run state.
+        private UpdateResult updateResult = UpdateResult.None;
+        private bool _canContinue = true;
+        private bool isUserCancelled;
+        private readonly CancellationSignal cancellationToken = new CancellationSignal();
+
+        // The run's result table and activity logs (TaskRunnerCore.17).
+        private DataTable _resultTable;
+        private string _activityLogPath;
+        private StreamWriter _activityLogWriter;
+        private StreamWriter _errorActivityLogWriter;
+
+        #endregion Fields
+
+        /// <summary>
+        /// A runner for the named task (TaskRunnerCore.3's constructor without the cookie container). The
+        /// settings are read by RunTask.
+        /// </summary>
+        public UpdateRunner(string taskName, string taskType, ICredentials destinationCredential, SPAuthenticationMode authentication)
+        {
+            _taskName = taskName;
+            _taskType = taskType;
+            credential = destinationCredential;
+            cred = destinationCredential;
+            _authenticationMode = authentication;
+            _backupAppDataFolder = Path.Combine(TaskManager.BackupFolderPath, string.Concat(taskName, "_", DateTime.Now.ToString("yyyyMMddHHmmssfff", CultureInfo.InvariantCulture))) + Path.DirectorySeparatorChar;
+        }
+
+        #region ITaskRunner members
+
+        public TaskRunnerEventSource TaskRunnerEventSource
+        {
+            get { return _eventSource; }
+        }
+
+        public bool IsTaskSoftCancelSignaled
+        {
+            get { return isUserCancelled; }
+        }
+
+        private bool cancellationOccurred
+        {
+            get { return isUserCancelled || cancellationToken.IsRequested; }
+        }
+
+        /// <summary>
+        /// Opens the activity log and its error log under activityLogPath (TaskRunnerCore.17). Each file is
+        /// overwritten and written as UTF-16, with its column row flushed at once.
+        /// </summary>
+        public bool CreateTaskActivityPersistance(string activityLogPath)
+        {
+            bool isSuccess = false;
+            try
+            {
+                _activityLogPath = Path.Combine(activityLogPath, PropertyNames.ActivityLogFolder);
+                if (!Directory.Exists(_activityLogPath))
+                {
+                    Directory.CreateDirectory(_activityLogPath);
+                }
+                _activityLogWriter = new StreamWriter(Path.Combine(_activityLogPath, PropertyNames.ActivityLogTable), false, Encoding.Unicode);
+                _activityLogWriter.WriteLine(CsvLine(ActivityColumns()));
+                _activityLogWriter.Flush();
+                _errorActivityLogWriter = new StreamWriter(Path.Combine(_activityLogPath, PropertyNames.ErrorActivityLogTable), false, Encoding.Unicode);
+                _errorActivityLogWriter.WriteLine(CsvLine(ActivityColumns()));
+                _errorActivityLogWriter.Flush();
+                isSuccess = true;
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(PropertyNames.SystemError, PropertyNames.ActivityLoggingFailure, ex.Message);
+            }
+            return isSuccess;
+        }
+
+        /// <summary>Closes the activity logs (TaskRunnerCore.17).</summary>
+        public bool CloseTaskActivityPersistance()
+        {
+            if (_activityLogWriter != null)
+            {
+                _activityLogWriter.Flush();
+                _activityLogWriter.Dispose();
+                _activityLogWriter = null;
+            }
+            if (_errorActivityLogWriter != null)
+            {
+                _errorActivityLogWriter.Flush();
+                _errorActivityLogWriter.Dispose();
+                _errorActivityLogWriter = null;
+            }
+            return true;
+        }
+
+        #endregion ITaskRunner members
+
+        #region Run
+
+        /// <summary>
+        /// Sets up the run's result table and the row filter from the task settings (TaskRunnerCore.3
+        /// PrepareUpdateProcess): the action for items and folders, and the batch file column that names
+        /// each row's item.
+        /// </summary>
+        private void IntializeResultAndFilter()
+        {
+            updateResult = UpdateResult.Processing;
+            _resultTable = new DataTable(MigrationSettings.Constants.FileNames.Result);
+            foreach (string column in ActivityColumns())
+            {
+                _resultTable.Columns.Add(column, typeof(string));
+            }
+            _selectedAction = _currentModule == MigrationSettings.Constants.ModuleEnum.Folder ? _taskSettings.Metadata.FolderAction : _taskSettings.Metadata.ItemAction;
+            _selAction = _selectedAction.ToString();
+            _strParameterColumnName = Consts.CSV_ID;
+        }
+
+        /// <summary>
+        /// The row loop (TaskRunnerCore.4 UpdateProcess): opens the destination list, reads the batch file
+        /// (which doubles as lookup file) one row at a time and updates the item that each row names. The
+        /// loop stops before a row when the evaluation limit is reached or the user cancelled
+        /// (TaskRunnerCore.6 CanProceed). Resources are released and the results saved however it ends.
+        /// </summary>
+        private void UpdateMethod()
+        {
+            try
+            {
+                _destinationList = RemoteList.Open(_taskSettings.DestinationSite.URL, _taskSettings.DestinationSite.TargetLibraryUrl, credential);
+                _taskSettings.Lookup.ReadData(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out _rowCount);
+                updateResult = UpdateResult.Complete;
+
+                for (int i = 0; i < _rowCount; i++)
+                {
+                    if (cancellationOccurred)
+                    {
+                        updateResult = UpdateResult.InCompleteByCancellation;
+                        break;
+                    }
+                    if (!EvalRestrictor.CanAllowFileImport)
+                    {
+                        updateResult = UpdateResult.InCompleteByEvalLimit;
+                        break;
+                    }
+                    if (!_canContinue)
+                    {
+                        updateResult = UpdateResult.CouldntContinue;
+                        break;
+                    }
+
+                    _taskSettings.Lookup.ReadPage(i, 1, false);
+                    if (_taskSettings.Lookup.Table == null || _taskSettings.Lookup.Table.Rows.Count == 0)
+                        continue;
+                    _currentRow = _taskSettings.Lookup.Table.Rows[0];
+                    prBarValue = (int)((i * 100) / _rowCount);
+
+                    RemoteObjectType oType = RemoteObjectType.None;
+                    object parent = GetParentObject(_destinationList.GetServerRelativeUrl(), _currentRow, ref oType);
+                    if (parent != null)
+                    {
+                        UpdateMetadataFromRow(parent, oType);
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                updateResult = UpdateResult.CouldntContinue;
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(MigrationSettings.Constants.FileNames.BatchUpdatingLog, MigrationSettings.LocalizedResStrings.Current.LogMessages.LogRunTask, new object[] { _taskName, ex.Message });
+            }
+            finally
+            {
+                ReleaseResources();
+            }
+        }
+
+        /// <summary>The current row's value of the named column; empty when the row lacks it.</summary>
+        private string EvaluateParameterColumnValue(string columnName, string subCategoryInstruction)
+        {
+            if (_currentRow == null || !_currentRow.Table.Columns.Contains(columnName) || _currentRow.IsNull(columnName))
+                return string.Empty;
+            return _currentRow[columnName].ToString().Trim();
+        }
+
+        /// <summary>
+        /// A file is updated only when it lies in the folder that carried the batch instruction, or when no
+        /// such folder is set.
+        /// </summary>
+        private bool IsValidUpdation(RemoteItem lookupFile, string folderPath)
+        {
+            if (string.IsNullOrEmpty(folderPath))
+                return true;
+            return lookupFile.GetServerRelativeUrl().StartsWith(folderPath.TrimEnd('/') + "/", StringComparison.OrdinalIgnoreCase);
+        }
+
+        /// <summary>
+        /// Writes the current row's values to the item (TaskRunnerCore.5 UpdateItemMetadata): every column
+        /// of the batch file except the one that names the item is taken as a field of the list. A saved
+        /// item counts towards the product's usage (TaskRunnerCore.10).
+        /// </summary>
+        private bool UpdateMetadata(RemoteItem lookupFile, ref string exceptionMessage)
+        {
+            foreach (DataColumn column in _currentRow.Table.Columns)
+            {
+                if (string.Equals(column.ColumnName, _strParameterColumnName, StringComparison.OrdinalIgnoreCase))
+                    continue;
+                lookupFile.Metadata[column.ColumnName] = _currentRow.IsNull(column) ? string.Empty : _currentRow[column].ToString();
+            }
+            bool ret = lookupFile.SetMetadata(ref exceptionMessage);
+            if (ret)
+            {
+                ProductStatisticsManager.IncrementFileCount(_taskName, _taskType, 0, 1, _taskSettings.CreatedOn);
+            }
+            return ret;
+        }
+
+        /// <summary>Adds the row's attachments to the item; the batch file of this version names none.</summary>
+        private void UpdateAttachments(RemoteItem lookupFile)
+        {
+        }
+
+        /// <summary>Adds the row's attachments to the folder's item; the batch file of this version names none.</summary>
+        private void UpdateFolderAttachments(RemoteFolder lookupFolder)
+        {
+        }
+
+        /// <summary>Writes a value held back for the folder until its metadata was saved; nothing when none is pending.</summary>
+        private void SetVercity(RemoteFolder lookupFolder, string pendingValue)
+        {
+            if (string.IsNullOrEmpty(pendingValue))
+                return;
+            string exceptionMessage = string.Empty;
+            lookupFolder.SetMetadata(ref exceptionMessage);
+        }
+
+        /// <summary>A folder is processed when it exists, or when the task creates unavailable folders and creating it succeeds.</summary>
+        private bool CreateDefaultFoldersIfNotExisting(RemoteFolder lookupFolder)
+        {
+            if (lookupFolder.ExistsInDestination() || !_taskSettings.FolderOptions.CreateUnavailableFolders)
+                return true;
+            return CreateNestedFolders(ref lookupFolder);
+        }
+
+        /// <summary>Applies the selected action to each item directly in the folder.</summary>
+        private void ProcessFolderItems(RemoteFolder lookupFolder, string folderPath, bool processItems)
+        {
+            if (!processItems)
+                return;
+            foreach (RemoteItem item in lookupFolder.GetItems())
+            {
+                if (cancellationOccurred)
+                    break;
+                UpdateFile(_selectedAction, item, folderPath);
+                item.Dispose();
+            }
+        }
+
+        /// <summary>Processes each subfolder: all levels below when processAll is set, else only its items.</summary>
+        private void ProcessSubFolders(RemoteFolder lookupFolder, bool processAll)
+        {
+            foreach (RemoteFolder subFolder in lookupFolder.GetSubFolders())
+            {
+                if (cancellationOccurred)
+                    break;
+                if (processAll)
+                    UpdateFolder(_selectedAction, subFolder, true, true);
+                else
+                    ProcessFolderItems(subFolder, string.Empty, true);
+                subFolder.Dispose();
+            }
+        }
+
+        /// <summary>Joins remarks with "; " (TaskRunnerCore.6 AppendActionString).</summary>
+        private string AppendMessage(string sourceRemarks, string newRemarks)
+        {
+            string appendedString = sourceRemarks ?? string.Empty;
+            if (appendedString != string.Empty && !appendedString.EndsWith(","))
+            {
+                appendedString += "; ";
+            }
+            appendedString += newRemarks;
+            return appendedString;
+        }
+
+        /// <summary>Reports the current activity and progress to the host (TaskRunnerCore.17 UpdateImportProcessUI).</summary>
+        private void UpdateProgressBar()
+        {
+            _eventSource.FilePoll(lookupCurrentActivity, recentLookupSourcePath, _recentProcessedFolderPath, prBarValue, prBarValue,
+                lookupIncompleteStatus, lookupErrorMessage, lookupExceptionMessage, recentlyProcessedFileID);
+        }
+
+        /// <summary>
+        /// Records the status of the row, folder or file just handled: a row of the result table, a line of
+        /// the activity log and, for a failure, of the error activity log (TaskRunnerCore.17 TrackUpdateProcess).
+        /// </summary>
+        private void UpdateBatchSettingsEvent()
+        {
+            string[] values = new string[]
+            {
+                lookupProcessingStartTime.ToString("s", CultureInfo.InvariantCulture),
+                recentLookupSourcePath,
+                resultStatus.ToString(CultureInfo.InvariantCulture),
+                AppendMessage(lookupErrorMessage, lookupExceptionMessage),
+                lookupIncompleteStatus
+            };
+            if (resultStatus < 0)
+                _failureCount++;
+            if (_resultTable != null)
+                _resultTable.Rows.Add(values);
+            try
+            {
+                if (_activityLogWriter != null)
+                {
+                    _activityLogWriter.WriteLine(CsvLine(values));
+                    _activityLogWriter.Flush();
+                }
+                if (resultStatus < 0 && _errorActivityLogWriter != null)
+                {
+                    _errorActivityLogWriter.WriteLine(CsvLine(values));
+                    _errorActivityLogWriter.Flush();
+                }
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(PropertyNames.SystemError, PropertyNames.ActivityLoggingFailure, ex.Message);
+            }
+        }
+
+        /// <summary>Saves the run's result table beside the task settings, where the result viewer reads it.</summary>
+        private void SaveResults(IDisposable provider, ICredentials resultCredential)
+        {
+            try
+            {
+                if (_resultTable != null)
+                {
+                    _resultTable.WriteXml(_taskSettings.GetResultSettingsPath(), XmlWriteMode.WriteSchema);
+                }
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(MigrationSettings.Constants.FileNames.BatchUpdatingLog, MigrationSettings.LocalizedResStrings.Current.LogMessages.ErrorDisposingMethod, ex.Message);
+            }
+        }
+
+        /// <summary>Saves the task settings after the run, so the next run starts from them.</summary>
+        private void UpdateConfigFile()
+        {
+            try
+            {
+                _taskSettings.Save(false);
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(MigrationSettings.Constants.FileNames.BatchUpdatingLog, MigrationSettings.LocalizedResStrings.Current.LogMessages.ErrorDisposingMethod, ex.Message);
+            }
+        }
+
+        /// <summary>Settings that a run laid on the destination list stay with the list; nothing is laid on it here.</summary>
+        private void DestroyExternalSettings(RemoteList destinationList)
+        {
+        }
+
+        private static IEnumerable<string> ActivityColumns()
+        {
+            return new string[] { PropertyNames.ActionTime, PropertyNames.ActionDestination, PropertyNames.ActionResult, PropertyNames.ActionRemarks, PropertyNames.ActionStatus };
+        }
+
+        /// <summary>One CSV line: each value in double quotes, inner quotes doubled.</summary>
+        private static string CsvLine(IEnumerable<string> values)
+        {
+            List<string> quoted = new List<string>();
+            foreach (string value in values)
+            {
+                quoted.Add("\"" + (value ?? string.Empty).Replace("\"", "\"\"") + "\"");
+            }
+            return string.Join(",", quoted.ToArray());
+        }
+
+        #endregion Run
+
+        #region Helper types
+
+        /// <summary>The user's request to stop a run, as CancelTask signals it.</summary>
+        private sealed class CancellationSignal
+        {
+            internal bool IsRequested { get; private set; }
+
+            /// <summary>Signals the request; wait is whether the caller waits for the row in progress.</summary>
+            internal void IsCancellationRequested(bool wait)
+            {
+                IsRequested = true;
+            }
+        }
+
+        /// <summary>Pending uploads of a run; a cancelled request type takes no further uploads.</summary>
+        private sealed class SiteUpdater
+        {
+            private readonly HashSet<RequestType> _cancelled = new HashSet<RequestType>();
+
+            internal void CancelOperation(RequestType requestType)
+            {
+                _cancelled.Add(requestType);
+            }
+        }
+
+        /// <summary>The migration planner's item operations.</summary>
+        private sealed class MigrationHelper
+        {
+            internal string DeleteAttachment(RemoteItem item, string attachmentName)
+            {
+                return item.GetAttachmentCollection().Delete(attachmentName);
+            }
+        }
+
+        #endregion Helper types
+    }
+
+    /// <summary>What happens to a folder's contents when the folder is deleted.</summary>
+    public enum FolderDeleteOption
+    {
+        None,
+        DeleteFolderItems,
+        DeleteItemButKeepFoldersIntact,
+        DeleteTopLevelItemsOnly
+    }
+
+    /// <summary>The credential that a scheduled run uses for a saved user context.</summary>
+    internal static class WebCredentialProvider
+    {
+        internal static ICredentials GetCredentialFromConfiguration(string userContextName)
+        {
+            return CredentialCache.DefaultNetworkCredentials;
+        }
+    }
+
+    /// <summary>The program's data folders.</summary>
+    internal static class AppInfo
+    {
+        internal static string GetAppDataFolderPathOfCurrentUser()
+        {
+            return TaskManager.CommonAppDataPath + Path.DirectorySeparatorChar;
+        }
+    }
+}

@@ -1,0 +1,167 @@
+using System;
+using System.Data;
+using System.IO;
+using Microsoft.SharePoint.Client;
+using Microsoft.SharePoint.Client.StandIn;
+using Pelvera.DocKIT.AllList;
+using Pelvera.DocKIT.AllList.Updating;
+using Pelvera.DocKIT.AllList.Updating.Model;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+using Pelvera.Windows.Application.Usage;
+using Xunit;
+
+namespace ListUpdater.Tests
+{
+    /// <summary>
+    /// The list updater's batch run through UpdateRunner against the SharePoint stand-in: a saved batch task
+    /// whose CSV file names each item by ID (CSV_ID) and gives its new field values.
+    /// </summary>
+    public class UpdateRunnerJobTests
+    {
+        private const string SiteUrl = "http://127.0.0.1/sites/updater";
+        private const string TaskName = "UpdateContacts";
+
+        /// <summary>A list Contacts with a Status column and two items (IDs 1 and 2), and a saved batch task over it.</summary>
+        private static void PrepareTask(DataRoot root, string batchCsv)
+        {
+            Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Path.Combine(root.Path, "sp"));
+            var web = SiteStore.EnsureWeb(SiteUrl, "Updater", "TEST\\admin");
+            SiteStore.CreateList(web, "Contacts", 100);
+            using (var context = new ClientContext(SiteUrl))
+            {
+                List list = context.Web.Lists.GetByTitle("Contacts");
+                list.Fields.AddFieldAsXml("<Field Type=\"Text\" DisplayName=\"Status\" Name=\"Status\" />", true, AddFieldOptions.DefaultValue);
+                foreach (string title in new[] { "Alpha", "Beta" })
+                {
+                    ListItem item = list.AddItem(new ListItemCreationInformation());
+                    item["Title"] = title;
+                    item["Status"] = "Open";
+                    item.Update();
+                }
+                context.ExecuteQuery();
+            }
+
+            string batchFile = Path.Combine(root.Path, "batch.csv");
+            System.IO.File.WriteAllText(batchFile, batchCsv);
+            TaskSettings task = TaskSettings.CreateInstance("", ListManagement.AllListUpdatingBatchMode);
+            task.TaskName = TaskName;
+            task.DestinationSite.URL = SiteUrl;
+            task.DestinationSite.TargetLibraryUrl = "Lists/Contacts";
+            task.BatchOptions.BatchFileName = batchFile;
+            task.Lookup.MetadataFile = batchFile;
+            task.Metadata.ItemAction = ItemActionOptions.Update;
+            task.Paginate = true;
+            Assert.True(task.Save(true));
+        }
+
+        private static string StatusOf(int id)
+        {
+            using (var context = new ClientContext(SiteUrl))
+            {
+                ListItem item = context.Web.Lists.GetByTitle("Contacts").GetItemById(id);
+                context.Load(item);
+                context.ExecuteQuery();
+                return (string)item["Status"];
+            }
+        }
+
+        private static RunTaskResult Run(DataRoot root)
+        {
+            var runner = new UpdateRunner(TaskName, ListManagement.AllListUpdatingBatchMode, null, SPAuthenticationMode.Windows);
+            Assert.True(runner.CreateTaskActivityPersistance(root.Path));
+            try
+            {
+                return runner.RunTask(TaskName, false);
+            }
+            finally
+            {
+                runner.CloseTaskActivityPersistance();
+            }
+        }
+
+        // Job 1: each row's values are written to the item that its CSV_ID names, and read back.
+        [Fact]
+        public void BatchFileRowsUpdateTheFieldsOfTheirItems()
+        {
+            using (var root = new DataRoot())
+            {
+                PrepareTask(root, "CSV_ID,Status\r\n2,Closed\r\n1,\"Done, checked\"\r\n");
+
+                Assert.Equal(RunTaskResult.Success, Run(root));
+
+                Assert.Equal("Done, checked", StatusOf(1));
+                Assert.Equal("Closed", StatusOf(2));
+            }
+        }
+
+        // Job 7: the result table beside the task and the activity log hold one row per batch row; a row
+        // whose ID names no item creates a new item in the list.
+        [Fact]
+        public void RunWritesItsResultsAndActivityLog()
+        {
+            using (var root = new DataRoot())
+            {
+                PrepareTask(root, "CSV_ID,Status\r\n1,Closed\r\n9,New\r\n");
+
+                Assert.Equal(RunTaskResult.Success, Run(root));
+                Assert.Equal("Closed", StatusOf(1));
+                Assert.Equal("New", StatusOf(3));
+
+                TaskSettings task = TaskSettings.CreateInstance(TaskName, ListManagement.AllListUpdatingBatchMode);
+                DataTable results = new DataTable();
+                results.ReadXml(task.GetResultSettingsPath());
+                Assert.Equal(2, results.Rows.Count);
+                Assert.Equal("2", results.Rows[0]["ActionResult"]);
+                Assert.Equal("1", results.Rows[1]["ActionResult"]);
+
+                string logFolder = Path.Combine(root.Path, "ActivityLogFolder");
+                Assert.Equal(3, System.IO.File.ReadAllLines(Path.Combine(logFolder, "ActivityLogTable")).Length);
+                Assert.Single(System.IO.File.ReadAllLines(Path.Combine(logFolder, "ErrorActivityLogTable")));
+            }
+        }
+
+        // A batch column that is no field of the list fails each row: the rows go to the error activity
+        // log, the items stay as they were and the run ends incomplete.
+        [Fact]
+        public void UnknownColumnFailsTheRowsAndTheRun()
+        {
+            using (var root = new DataRoot())
+            {
+                PrepareTask(root, "CSV_ID,Colour\r\n1,Red\r\n");
+
+                Assert.Equal(RunTaskResult.CouldntContinue, Run(root));
+                Assert.Equal("Open", StatusOf(1));
+
+                string[] errors = System.IO.File.ReadAllLines(Path.Combine(root.Path, "ActivityLogFolder", "ErrorActivityLogTable"));
+                Assert.Equal(2, errors.Length);
+                Assert.Contains("\"-800\"", errors[1]);
+            }
+        }
+
+        // The evaluation gate: an evaluation edition with no allowance left stops the run before the first
+        // row, and the run ends with EvalLimitReached (the engine's InCompleteByEvalLimit).
+        [Fact]
+        public void RunStopsAtTheEvaluationLimit()
+        {
+            EvalTypeEnum edition = Product.EvalType;
+            double allowed = EvalRestrictor.MaximumAllowedFilesCount;
+            try
+            {
+                using (var root = new DataRoot())
+                {
+                    PrepareTask(root, "CSV_ID,Status\r\n1,Closed\r\n");
+                    Product.EvalType = EvalTypeEnum.Eval;
+                    EvalRestrictor.MaximumAllowedFilesCount = 0;
+
+                    Assert.Equal(RunTaskResult.EvalLimitReached, Run(root));
+                    Assert.Equal("Open", StatusOf(1));
+                }
+            }
+            finally
+            {
+                Product.EvalType = edition;
+                EvalRestrictor.MaximumAllowedFilesCount = allowed;
+            }
+        }
+    }
+}
