@@ -1,5 +1,4 @@
 Namespace Tasks
-    <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Class MainForm
         Inherits System.Windows.Forms.Form
 

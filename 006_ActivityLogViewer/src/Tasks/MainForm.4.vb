@@ -7,7 +7,6 @@ Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.Windows.Application.UI
 
 Namespace Tasks
-    <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Public Class MainForm
         Inherits Form
         Implements IActivityLogView, IActivityLogFilter, IActionHost, IActivityLogDialog, IProcessStatusUpdatable, IActions

@@ -324,9 +324,6 @@ Partial Public Class MainForm
 
     Dim processNames As New Dictionary(Of System.Diagnostics.Process, String)
 
-    Dim ActiveWatcher As New IWatcher(False)
-
-    Dim SecondaryWatcher As New IWatcher(True)
 
     Dim hasStarted As Boolean = False
 

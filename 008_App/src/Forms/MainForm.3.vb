@@ -7,7 +7,6 @@ Imports Pelvera.SPListX.Exporting.Model
 #End Region
 
 Namespace Forms
-    <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class MainForm
         Inherits Form
         Implements IFormHost, IFormState, IActivityLogController, ITaskHost, IRefreshable

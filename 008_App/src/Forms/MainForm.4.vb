@@ -9,7 +9,6 @@ Imports Pelvera.Windows.Application.Schedule
 
 Namespace Forms
 
-    <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class MainForm
         Inherits Form
         Implements IFormHost, IFormState, IActivityLogController, ITaskHost, IMainFormView

@@ -7,7 +7,6 @@ Imports System.ServiceModel
 Imports Pelvera.Windows.Application.Schedule
 
 Namespace Forms
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MainForm
     Inherits Form
     Implements IFormHost
@@ -16,8 +15,8 @@ Partial Public Class MainForm
     Implements ITaskHost
     Implements IWatcherClient
 
-    Private WithEvents ActiveWatcher As IWatcher
-    Private WithEvents SecondaryWatcher As IWatcher
+    Private WithEvents ActiveWatcher As New IWatcher(False)
+    Private WithEvents SecondaryWatcher As New IWatcher(True)
 
     Private Sub HandleKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 

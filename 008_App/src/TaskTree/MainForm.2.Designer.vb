@@ -1,5 +1,4 @@
 Namespace TaskTree
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MainForm
     Inherits System.Windows.Forms.Form
 

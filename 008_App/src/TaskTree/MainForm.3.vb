@@ -6,7 +6,6 @@ Imports Pelvera.Windows.Application.Schedule
 Imports Pelvera.Windows.Application.Usage
 
 Namespace TaskTree
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MainForm
   Inherits System.Windows.Forms.Form
   Implements IComponentHost, IMainFormActions, IActionHandler, IHistoryNavigator, StatusUpdates.IProcessStatusUpdater

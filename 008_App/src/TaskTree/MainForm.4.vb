@@ -5,7 +5,6 @@ Imports Pelvera.SPListX
 Imports Pelvera.Windows.Application.Schedule
 
 Namespace TaskTree
-    <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class MainForm
         Inherits Form
         Implements IComponentHost, IMainFormActions, IActionHandler, IHistoryNavigator, ISelfBrandable
@@ -294,9 +293,9 @@ Namespace TaskTree
 
 #Region "Member Variables"
 
-        Private WithEvents processStatusUpdater As ProcessStatusReporter
+        Private WithEvents processStatusUpdater As ProcessStatusReporter = New ProcessStatusReporter(False)
 
-        Private WithEvents processStatusUpdaterWithCancel As ProcessStatusReporter
+        Private WithEvents processStatusUpdaterWithCancel As ProcessStatusReporter = New ProcessStatusReporter(True)
 
 #End Region
 

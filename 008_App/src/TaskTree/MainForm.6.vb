@@ -1,5 +1,4 @@
 Namespace TaskTree
-    <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class MainForm
         Inherits System.Windows.Forms.Form
         Implements IComponentHost, IMainFormActions, IActionHandler, IHistoryNavigator, IFormExtension

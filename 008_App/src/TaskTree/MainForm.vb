@@ -141,8 +141,6 @@ Namespace TaskTree
         ''' </summary>
         Private activeProcessNames As ArrayList = New ArrayList
         Private processNameMap As Dictionary(Of Process, String) = New Dictionary(Of Process, String)
-        Private processStatusUpdater As ProcessStatusReporter = New ProcessStatusReporter(False)
-        Private processStatusUpdaterWithCancel As ProcessStatusReporter = New ProcessStatusReporter(True)
         Private cancelRequested As Boolean = False
         Private cellEditor As TextBox = New TextBox
 

@@ -1,0 +1,2 @@
+' The window's controls are Friend (designer style); its tests reach them.
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("MainWindows.Tests")>

@@ -1,0 +1,97 @@
+Imports System.IO
+
+Namespace TaskTree
+    ' State and members of the list-exporter task manager that its files use and that no file holds.
+    Partial Public Class MainForm
+
+        Private Delegate Sub UpdateTreeDelegate(ByVal taskName As String, ByVal taskProcess As Process)
+
+        Private withoutCancel As Boolean
+        Private isLeftButtonDown As Boolean
+        Private SelectedTaskName As String = String.Empty
+        Private totalNoOfTasks As Integer
+        Private TotalNoOfTasksIterated As Integer
+        Private prevTaskHistoryRowIndex As Integer = -1
+        Private cancelController As CancelController
+
+        ''' <summary>Marks the selected run as read (IActionHandler).</summary>
+        Public Sub SetFlagAsRead() Implements IActionHandler.SetFlagAsRead
+            Unread = False
+        End Sub
+
+        ''' <summary>Key of a task row: its name, its category (type) and owner.</summary>
+        Private Partial Structure TaskKey
+            Public ReadOnly Property TaskName As String
+                Get
+                    Return ApplicationName
+                End Get
+            End Property
+            Public ReadOnly Property TaskType As String
+                Get
+                    Return IsApplicationLibrary
+                End Get
+            End Property
+            Public Property TaskOwner As String
+                Get
+                    Return strongName
+                End Get
+                Set(ByVal value As String)
+                    strongName = value
+                End Set
+            End Property
+        End Structure
+
+        ''' <summary>
+        ''' Runs one of the program's commands: the tool of that name beside the program, with its
+        ''' argument. The process is tracked until it exits, so the window is not closed under it.
+        ''' </summary>
+        Private Sub DirectoryUsageLog(ByVal command As String, ByVal argument As String)
+            Try
+                Dim taskProcess As New Process()
+                taskProcess.StartInfo = New ProcessStartInfo(Path.Combine(AppPaths.ApplicationPath(), command), argument)
+                taskProcess.EnableRaisingEvents = True
+                AddHandler taskProcess.Exited, AddressOf OnProcessExited
+                taskProcess.Start()
+                TrackProcessStart(command, taskProcess)
+            Catch ex As Exception
+                Logger.GetInstance().WriteToLog(ResourceStrings.MainFormLogSource(), command, ex.Message)
+            End Try
+        End Sub
+
+        Private Sub HandleProcessExit(ByVal taskName As String, ByVal taskProcess As Process)
+            TrackProcessStop(taskName, taskProcess)
+            UpdateTaskCommandState(taskName)
+        End Sub
+
+        Private Sub LoadProcessFile(ByVal taskName As String)
+            LoadProcessFiles(New List(Of String) From {taskName})
+        End Sub
+
+        ''' <summary>Adds the saved task to the tree.</summary>
+        Private Sub LoadTaskBase(ByVal taskName As String)
+            AddTaskRow(LoadTaskInfo(taskName, GetTaskFilePath(taskName)), GetTaskFilePath(taskName), Nothing)
+        End Sub
+
+        ''' <summary>The log commands need a selected run of the history.</summary>
+        Private Sub SetOpenLogMenuItem()
+            Dim hasRun As Boolean = TaskHistoryGridView.SelectedRows.Count > 0
+            ViewActivityLogMenuItem.Enabled = hasRun
+            ViewActivityLogButton.Enabled = hasRun
+            OpenLogFolderButton.Enabled = TaskHistoryGridView.Rows.Count > 0
+        End Sub
+
+        Private Sub ResizeHistoryColumns()
+            TaskHistoryGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+            TaskHistoryGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
+        End Sub
+
+        ''' <summary>A task-state menu item sets the state shown for the selected task.</summary>
+        Private Sub OnTaskStateMenuItemClick(ByVal sender As Object, ByVal e As EventArgs)
+            Dim item As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
+            If TaskTreeGridView.SelectedRows.Count > 0 Then
+                TaskTreeGridView.SelectedRows(TaskTreeGridView.SelectedRows.Count - 1).Cells(ResourceStrings.TaskStateColumnName()).Value = item.Text
+            End If
+        End Sub
+
+    End Class
+End Namespace

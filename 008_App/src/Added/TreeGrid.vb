@@ -1,0 +1,217 @@
+' Missing tree grid of the two main windows, written from their callers: a DataGridView whose
+' rows hold child rows that are shown under them when they are expanded.
+
+''' <summary>A row of the tree grid with its child rows.</summary>
+Public Class TreeGridRow
+    Inherits DataGridViewRow
+
+    Private ReadOnly _children As New TreeRowCollection(Me)
+    Friend ParentRow As TreeGridRow
+
+    Public Function ChildRows() As TreeRowCollection
+        Return _children
+    End Function
+
+    Public ReadOnly Property Items As TreeRowCollection
+        Get
+            Return _children
+        End Get
+    End Property
+
+    Public ReadOnly Property Nodes As TreeRowCollection
+        Get
+            Return _children
+        End Get
+    End Property
+
+    ''' <summary>Shows the child rows under the row.</summary>
+    Public Sub Expand()
+        For Each child As TreeGridRow In _children
+            If child.Index >= 0 Then child.Visible = True
+        Next
+    End Sub
+
+    ''' <summary>Hides the child rows (and theirs).</summary>
+    Public Sub Collapse()
+        For Each child As TreeGridRow In _children
+            child.Collapse()
+            If child.Index >= 0 AndAlso Not child.Selected Then child.Visible = False
+        Next
+    End Sub
+End Class
+
+''' <summary>Child rows of a row (or the top rows of the grid); added rows show in the grid.</summary>
+Public Class TreeRowCollection
+    Inherits System.Collections.ObjectModel.Collection(Of TreeGridRow)
+
+    Private ReadOnly _owner As TreeGridRow
+    Private _grid As DataGridView
+
+    Public Sub New(ByVal owner As TreeGridRow)
+        _owner = owner
+    End Sub
+
+    Friend Sub New(ByVal grid As DataGridView)
+        _grid = grid
+    End Sub
+
+    Private ReadOnly Property Grid As DataGridView
+        Get
+            If _grid IsNot Nothing Then Return _grid
+            Return If(_owner Is Nothing, Nothing, _owner.DataGridView)
+        End Get
+    End Property
+
+    ''' <summary>Adds a placeholder row that shows only the text (a row not yet loaded).</summary>
+    Public Overloads Function Add(ByVal text As String) As TreeGridRow
+        Dim row As New TreeGridRow()
+        Dim target As DataGridView = Grid
+        If target IsNot Nothing Then row.CreateCells(target, text)
+        Add(row)
+        Return row
+    End Function
+
+    Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As TreeGridRow)
+        MyBase.InsertItem(index, item)
+        item.ParentRow = _owner
+        Dim target As DataGridView = Grid
+        If target IsNot Nothing AndAlso item.Index < 0 Then
+            Dim at As Integer = target.Rows.Count
+            If _owner IsNot Nothing AndAlso _owner.Index >= 0 Then at = Math.Min(target.Rows.Count, _owner.Index + Count)
+            target.Rows.Insert(at, item)
+        End If
+    End Sub
+
+    Protected Overrides Sub RemoveItem(ByVal index As Integer)
+        Dim item As TreeGridRow = Me(index)
+        For Each child As TreeGridRow In item.ChildRows().ToList()
+            item.ChildRows().Remove(child)
+        Next
+        If item.DataGridView IsNot Nothing AndAlso item.Index >= 0 Then item.DataGridView.Rows.Remove(item)
+        MyBase.RemoveItem(index)
+    End Sub
+
+    Protected Overrides Sub ClearItems()
+        For i As Integer = Count - 1 To 0 Step -1
+            RemoveItem(i)
+        Next
+    End Sub
+End Class
+
+''' <summary>The tree grid: its top rows are ChildRows/Items/Nodes.</summary>
+Public Class TreeGridView
+    Inherits DataGridView
+
+    Private ReadOnly _top As TreeRowCollection
+    Private _imageList As ImageList
+    Private _imageIndication As Boolean
+
+    Public Sub New()
+        _top = New TreeRowCollection(CType(Me, DataGridView))
+    End Sub
+
+    Public Function ChildRows() As TreeRowCollection
+        Return _top
+    End Function
+
+    Public ReadOnly Property Items As TreeRowCollection
+        Get
+            Return _top
+        End Get
+    End Property
+
+    Public ReadOnly Property Nodes As TreeRowCollection
+        Get
+            Return _top
+        End Get
+    End Property
+
+    Public ReadOnly Property TaskRows As DataGridViewRowCollection
+        Get
+            Return Rows
+        End Get
+    End Property
+
+    Public Function GridRows() As DataGridViewRowCollection
+        Return Rows
+    End Function
+
+    Public Sub SetImageList(ByVal images As ImageList)
+        _imageList = images
+    End Sub
+
+    Public Sub SetImageIndicationEnabled(ByVal enabled As Boolean)
+        _imageIndication = enabled
+    End Sub
+End Class
+
+' Launcher window names.
+
+''' <summary>Grid of the launcher: categories with their tasks.</summary>
+Public Class IActivityGrid
+    Inherits TreeGridView
+
+    Public ReadOnly Property ColorRows As TreeRowCollection
+        Get
+            Return ChildRows()
+        End Get
+    End Property
+End Class
+
+''' <summary>A category (colour band) or task row of the launcher grid.</summary>
+Public Class ColorRow
+    Inherits TreeGridRow
+
+    Private _image As Image
+
+    Public Function GetCells() As DataGridViewCellCollection
+        Return Cells
+    End Function
+
+    Public Sub SetImage(ByVal image As Image)
+        _image = image
+    End Sub
+
+    Public Function GetImage() As Image
+        Return _image
+    End Function
+End Class
+
+''' <summary>Text column that can show an image beside its text.</summary>
+Public Class IColumnBinder
+    Inherits DataGridViewTextBoxColumn
+
+    Private _image As Image
+
+    Public Sub SetImage(ByVal image As Image)
+        _image = image
+    End Sub
+End Class
+
+''' <summary>A row of links (modules, start pages) in the launcher's side panel.</summary>
+Public Class ProgressGauge
+    Inherits FlowLayoutPanel
+
+    Private _maximumWidth As Double
+    Private _linkFont As Font
+    Private _linkColor As Color = Color.RoyalBlue
+
+    Public Sub SetAutoAdjustVisibility(ByVal value As Boolean)
+        AutoSize = value
+    End Sub
+    Public Sub SetMaximumWidth(ByVal value As Double)
+        _maximumWidth = value
+    End Sub
+    Public Sub SetLinkFont(ByVal value As Font)
+        _linkFont = value
+    End Sub
+    Public Sub SetPrimaryLinksSpacing(ByVal value As Double)
+        Padding = New Padding(CInt(value))
+    End Sub
+    Public Sub SetLinksSpacing(ByVal value As Double)
+        Margin = New Padding(CInt(value))
+    End Sub
+    Public Sub SetNormalLinkColor(ByVal value As Color)
+        _linkColor = value
+    End Sub
+End Class
