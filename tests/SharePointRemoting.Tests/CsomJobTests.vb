@@ -37,7 +37,7 @@ Public Class CsomJobTests
     Public Sub UploadedFile_IsReadBack()
         Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
         Dim library As SPList = web.Lists(CsomSite.LibraryTitle)
-        Dim url As String = library.ServerRelativeUrl.TrimEnd("/"c) & "/report.txt"
+        Dim url As String = library.OriginalServerRelativeUrl.TrimEnd("/"c) & "/report.txt"
         Dim content As Byte() = Text.Encoding.UTF8.GetBytes("quarterly figures")
 
         Dim target As SPFile = library.GetFile(url)

@@ -58,18 +58,9 @@ Public Class SharePointJobsTests
     End Sub
 
     <Fact>
-    Public Sub FormsSignIn_GivesTheCookieThatOpensTheSite_AndRefusesAWrongPassword()
-        ' What HttpRequestManager.GetCookie does: Mode, then Login; the cookie then opens the site.
-        Dim cookies As New CookieContainer()
-        Dim authentication As New AuthenticationManagement.Authentication() With {.Url = _site.SiteUrl & "/_vti_bin/authentication.asmx", .CookieContainer = cookies}
-        Assert.Equal(AuthenticationManagement.AuthenticationMode.Forms, authentication.Mode())
-        Assert.Equal(AuthenticationManagement.LoginErrorCode.PasswordNotMatch, authentication.Login(StandInSite.FormsLogin, "wrong").ErrorCode)
-        Dim result As AuthenticationManagement.LoginResult = authentication.Login(StandInSite.FormsLogin, StandInSite.FormsPassword)
-        Assert.Equal(AuthenticationManagement.LoginErrorCode.NoError, result.ErrorCode)
-        Assert.NotNull(cookies.GetCookies(New Uri(_site.SiteUrl))(result.CookieName))
-
-        Dim webs As New WebManagement.Webs() With {.Url = _site.SiteUrl & "/_vti_bin/webs.asmx", .CookieContainer = cookies}
-        Assert.Equal("Test Site", webs.GetWeb(".").Attributes("Title").Value)
+    Public Sub Connect_WithFormsAccount_SignsInAndReturnsTheSite()
+        Dim web As SPWeb = _site.Forms().Connect(_site.SiteUrl)
+        Assert.Equal("Test Site", web.Title)
     End Sub
 
 #End Region
@@ -79,9 +70,18 @@ Public Class SharePointJobsTests
     <Fact>
     Public Sub SiteTree_ShowsSubSitesAndLists()
         Dim web As SPWeb = _site.Windows().Connect(_site.SiteUrl)
-        Assert.Equal(1, web.Webs.Count)
+        Dim subSite As SPWeb = web.Webs.Cast(Of SPWeb)().Single()
+        Assert.Equal(_site.SiteUrl & "/projects", subSite.Url)
+        Assert.Empty(subSite.Lists.Cast(Of SPList)())
         Dim titles As List(Of String) = web.Lists.Cast(Of SPList)().Select(Function(l) l.Title).ToList()
         Assert.Equal({"Shared Documents", "Tasks"}, titles.OrderBy(Function(t) t))
+    End Sub
+
+    <Fact>
+    Public Sub Library_FindsAFileByItsUrl_AndGivesItsAbsoluteUrl()
+        Dim web As SPWeb = _site.Windows().Connect(_site.SiteUrl)
+        Dim summary As SPFile = web.Lists("Shared Documents").GetFile(_site.SiteUrl & "/Shared Documents/Reports/summary.txt")
+        Assert.Equal(_site.SiteUrl & "/Shared Documents/Reports/summary.txt", summary.AbsoluteUrl)
     End Sub
 
 #End Region
@@ -238,13 +238,47 @@ Public Class SharePointJobsTests
         Dim manager As HttpRequestManager = _site.Windows()
         Dim web As SPWeb = manager.Connect(_site.SiteUrl)
         Assert.True(web.AssociatedSearchService.IsServiceAccessible)
-        Dim search As EnterpriseSearchManagement.QueryService = Proxy(Of EnterpriseSearchManagement.QueryService)(manager, "search.asmx")
-        ' The keyword packet that KeywordQuery builds for AdvancedSearch.
-        Dim packet As String = "<?xml version='1.0' encoding='utf-8' ?><QueryPacket xmlns='urn:Microsoft.Search.Query' Revision='1000'><Query domain='QDomain'><Context><QueryText type='STRING'>budget</QueryText></Context><Range><StartAt>1</StartAt><Count>100</Count></Range></Query></QueryPacket>"
-        Dim response As XmlElement = Element(search.Query(packet))
-        Dim titles As List(Of String) = response.SelectNodes("//*[local-name()='Document']/*[local-name()='Title']").Cast(Of XmlNode)().Select(Function(n) n.InnerText).ToList()
-        Assert.Equal({"Prepare budget"}, titles)
+        Dim query As New Search.KeywordQuery(web, web.AssociatedSearchService) With {.QueryString = "budget"}
+        Dim search As New SearchRequest(web.Url, query)
+        manager.SendRequest(RequestType.CollectSearchResult, search, False, "")
+        Assert.Equal({"Prepare budget"}, search.Found.Select(Function(r) r.Title))
     End Sub
+
+    ''' <summary>The advanced search's request: keeps what the search service finds.</summary>
+    Private NotInheritable Class SearchRequest
+        Implements Search.ISearchCollectRequest
+
+        Private ReadOnly _url As String
+        Private ReadOnly _query As Search.Query
+        Public ReadOnly Found As New List(Of Search.SearchRequestResult)
+
+        Public Sub New(ByVal url As String, ByVal query As Search.Query)
+            _url = url
+            _query = query
+        End Sub
+
+        Public Sub OnCollect(ByVal result As RequestResult) Implements ICollectRequest.OnCollect
+            Found.Add(CType(result, Search.SearchRequestResult))
+        End Sub
+
+        Public ReadOnly Property Url As String Implements IRequest.Url
+            Get
+                Return _url
+            End Get
+        End Property
+
+        Public ReadOnly Property SearchQuery As Search.Query Implements Search.ISearchCollectRequest.SearchQuery
+            Get
+                Return _query
+            End Get
+        End Property
+
+        Public ReadOnly Property SearchServiceType As Search.SearchServiceType Implements Search.ISearchCollectRequest.SearchServiceType
+            Get
+                Return Search.SearchServiceType.EnterpriseSearch
+            End Get
+        End Property
+    End Class
 
 #End Region
 

@@ -41,7 +41,6 @@ Public NotInheritable Class StandInSite
         _server = New StandInServer(New ServerOptions With {.Port = Port, .Root = Root, .Version = "6.0.2.8165"})
         Seed()
         _server.Start()
-        PointServiceSettingsHere()
 
         _logFolder = Path.Combine(Root, "_log")
         Directory.CreateDirectory(_logFolder)
@@ -50,20 +49,6 @@ Public NotInheritable Class StandInSite
         writer.ProductLongName = "SharePoint stand-in tests"
         writer.ProductVersion = "1.0"
         writer.ErrorLogPath = _logFolder
-    End Sub
-
-    ''' <summary>
-    ''' The SOAP proxies start from their web-service URL settings (callers then set the URL of the
-    ''' site they talk to). 032's settings hold no default, so they are pointed at this server.
-    ''' </summary>
-    Private Sub PointServiceSettingsHere()
-        Dim settingsType As Type = GetType(HttpRequestManager).Assembly.GetType("My.MySettings")
-        Dim settings As System.Configuration.ApplicationSettingsBase = CType(settingsType.GetProperty("Default", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
-        For Each setting As System.Configuration.SettingsProperty In settings.Properties
-            If String.IsNullOrEmpty(CStr(settings(setting.Name))) Then
-                settings(setting.Name) = "http://127.0.0.1:" & Port & "/_vti_bin/" & setting.Name.Substring(setting.Name.LastIndexOf("_"c) + 1) & ".asmx"
-            End If
-        Next
     End Sub
 
     Private Shared Function FreePort() As Integer

@@ -18,7 +18,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/AreaService.asmx")>
         Public ReadOnly Property Pelvera_Office_SharePoint_Remoting_AreaManagement_AreaService() As String
             Get
                 Return CType(Me("Pelvera_Office_SharePoint_Remoting_AreaManagement_AreaService"), String)
@@ -27,7 +27,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Lists.asmx")>
         Public ReadOnly Property Pelvera_Office_SharePoint_Remoting_ListManagement_Lists() As String
             Get
                 Return CType(Me("Pelvera_Office_SharePoint_Remoting_ListManagement_Lists"), String)
@@ -36,7 +36,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/SPDefinitionService.asmx")>
         Public ReadOnly Property Pelvera_Office_SharePoint_Remoting_ROMDefinitionManagement_SPDefinitionService() As String
             Get
                 Return CType(Me("Pelvera_Office_SharePoint_Remoting_ROMDefinitionManagement_SPDefinitionService"), String)
@@ -45,7 +45,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/SiteData.asmx")>
         Public ReadOnly Property Pelvera_Office_SharePoint_Remoting_SiteDataManagement_SiteData() As String
             Get
                 Return CType(Me("Pelvera_Office_SharePoint_Remoting_SiteDataManagement_SiteData"), String)
@@ -54,7 +54,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Sites.asmx")>
         Public ReadOnly Property Pelvera_Office_SharePoint_Remoting_SiteManagement_Sites() As String
             Get
                 Return CType(Me("Pelvera_Office_SharePoint_Remoting_SiteManagement_Sites"), String)
@@ -63,7 +63,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Taxonomy.asmx")>
         Public ReadOnly Property Pelvera_Office_SharePoint_Remoting_TaxonomyManagement_Taxonomy_x0020_web_x0020_service() As String
             Get
                 Return CType(Me("Pelvera_Office_SharePoint_Remoting_TaxonomyManagement_Taxonomy_x0020_web_x0020_service"), String)
@@ -72,7 +72,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Versions.asmx")>
         Public ReadOnly Property Pelvera_Office_SharePoint_Remoting_VersionManagement_Versions() As String
             Get
                 Return CType(Me("Pelvera_Office_SharePoint_Remoting_VersionManagement_Versions"), String)
@@ -81,7 +81,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Views.asmx")>
         Public ReadOnly Property Pelvera_Office_SharePoint_Remoting_ViewManagement_Views() As String
             Get
                 Return CType(Me("Pelvera_Office_SharePoint_Remoting_ViewManagement_Views"), String)
@@ -90,7 +90,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Webs.asmx")>
         Public ReadOnly Property Pelvera_Office_SharePoint_Remoting_WebManagement_Webs() As String
             Get
                 Return CType(Me("Pelvera_Office_SharePoint_Remoting_WebManagement_Webs"), String)
@@ -99,7 +99,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Admin.asmx")>
         Public ReadOnly Property Pelvera_SharePoint_Remoting_Admin_Admin() As String
             Get
                 Return CType(Me("Pelvera_SharePoint_Remoting_Admin_Admin"), String)
@@ -108,7 +108,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Copy.asmx")>
         Public ReadOnly Property Pelvera_SharePoint_Remoting_CopyManagement_Copy() As String
             Get
                 Return CType(Me("Pelvera_SharePoint_Remoting_CopyManagement_Copy"), String)
@@ -117,7 +117,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/FormsServices.asmx")>
         Public ReadOnly Property Pelvera_SharePoint_Remoting_FormServiceManagement_FormsServicesWebService() As String
             Get
                 Return CType(Me("Pelvera_SharePoint_Remoting_FormServiceManagement_FormsServicesWebService"), String)
@@ -126,7 +126,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Meetings.asmx")>
         Public ReadOnly Property Pelvera_SharePoint_Remoting_MeetingsManagement_Meetings() As String
             Get
                 Return CType(Me("Pelvera_SharePoint_Remoting_MeetingsManagement_Meetings"), String)
@@ -135,7 +135,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/WebPartPages.asmx")>
         Public ReadOnly Property Pelvera_SharePoint_Remoting_WebpartManagement_WebPartPagesWebService() As String
             Get
                 Return CType(Me("Pelvera_SharePoint_Remoting_WebpartManagement_WebPartPagesWebService"), String)
@@ -144,7 +144,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Workflow.asmx")>
         Public ReadOnly Property Pelvera_SharePoint_Remoting_WorkflowManagement_Workflow() As String
             Get
                 Return CType(Me("Pelvera_SharePoint_Remoting_WorkflowManagement_Workflow"), String)

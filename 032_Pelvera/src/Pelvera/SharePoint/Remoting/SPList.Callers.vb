@@ -44,8 +44,11 @@ Namespace Pelvera.SharePoint.Remoting
             If id.Length > 0 Then Me.m_id = New Guid(id)
             Dim rootFolder As String = ListAttribute(listXml, "RootFolder")
             If rootFolder.Length > 0 Then
+                ' As LoadList does from the default view URL: the list folder is the original URL,
+                ' and ServerRelativeUrl is one segment above it ("/" at the server root).
                 Me.m_originalServerRelativeUrl = rootFolder
-                Me.m_serverRelativeUrl = rootFolder
+                Me.m_serverRelativeUrl = rootFolder.Substring(0, Math.Max(rootFolder.LastIndexOf("/"c), 0))
+                If Me.m_serverRelativeUrl.Length = 0 Then Me.m_serverRelativeUrl = "/"
             End If
             If listXml("Fields") IsNot Nothing Then LoadFields(listXml)
         End Sub

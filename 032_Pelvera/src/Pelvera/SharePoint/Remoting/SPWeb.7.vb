@@ -351,7 +351,7 @@ Namespace Pelvera.SharePoint.Remoting
           Dim webCollectResult As WebRequestResult = CType(result, WebRequestResult)
           ' Every collected result becomes a new child SPWeb of the parent. Nothing checks for
           ' duplicates, so collecting twice adds every site twice.
-          Me.InternalAdd(New SPWeb(webCollectResult.Title, webCollectResult.Url, _parentWebObj))
+          Me.InternalAdd(New SPWeb(webCollectResult.Url, webCollectResult.Title, _parentWebObj))
       End Sub
 
       Public ReadOnly Property Url() As String Implements IWebCollectRequest.Url

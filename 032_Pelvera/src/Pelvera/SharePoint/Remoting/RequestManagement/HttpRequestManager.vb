@@ -1174,7 +1174,7 @@ Public Class HttpRequestManager
                 'get the authentication URI from the the Remoting URI
                 authenticator.Url = GetManagementUrl(targetUrl, SPWebServiceManagementName.Authentication)
                 authenticator.Credentials = _credentials
-                authenticator.CookieContainer = _cookieContainer
+                authenticator.CookieContainer = New Net.CookieContainer
                 formAuth = CType(authenticator.Mode(), AuthenticationMode)
 
                 result = authenticator.Login(userCredential.UserName, userCredential.Password)

@@ -432,7 +432,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     service = New Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData
                     service.Url = HttpRequestManager.GetManagementUrl(siteURL, HttpRequestManager.SPWebServiceManagementName.SiteData)
                     service.Credentials = Me.Credentials
-                    Me.zv.AssociateCredentialConfiguration(service, webURL)
+                    Me.zv.AssociateCredentialConfiguration(service, siteURL)
                     service.GetSiteAndWeb(fileUrl, siteURL, webURL)
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetWebUrlFromUrl", ex.Message)

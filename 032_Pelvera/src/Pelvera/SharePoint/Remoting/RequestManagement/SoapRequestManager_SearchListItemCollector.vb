@@ -50,11 +50,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me.useExternalBase = extendedResult
                 Me.managedPropertyIdVsNames = New Dictionary(Of String, String)
                 Me.searchCompleted = New AutoResetEvent(False)
-                ' SoapRequestManager.11/.12.vb read the same request, manager and signal as EpQHT,
-                ' adx and aei.
+                ' SoapRequestManager.11/.12.vb read the same request, manager, signal and property
+                ' table as EpQHT, adx, aei and aek.
                 Me.EpQHT = collectRequest
                 Me.adx = requestManager
                 Me.aei = Me.searchCompleted
+                Me.aek = Me.managedPropertyIdVsNames
             End Sub
 
             ''' <summary>
