@@ -15,13 +15,13 @@ Partial Friend NotInheritable Class ad
     ''' Every offset and byte count in this class is even; keeping new entries even keeps them in
     ''' step with the existing slices.
     ''' </summary>
-    Friend Shared Function ªҝ() As String
+    Friend Shared Function ªҝ_() As String
         Return e.GetString(h, 90432, 22)
     End Function
     Friend Shared Function ªҢ() As String
         Return e.GetString(h, 2154, 62)
     End Function
-    Friend Shared Function ªң() As String
+    Friend Shared Function ªң_() As String
         Return e.GetString(h, 576, 130)
     End Function
     Friend Shared Function ªҮ() As String
@@ -31,31 +31,31 @@ Partial Friend NotInheritable Class ad
     ''' ªҰ ends at byte 5813 and this slice starts at 5814. Slices sit back to back here, so
     ''' widening one without moving its neighbour makes the two share bytes.
     ''' </summary>
-    Friend Shared Function ªү() As String
+    Friend Shared Function ªү_() As String
         Return e.GetString(h, 5814, 4)
     End Function
     Friend Shared Function ªҰ() As String
         Return e.GetString(h, 5722, 92)
     End Function
-    Friend Shared Function ªұ() As String
+    Friend Shared Function ªұ_() As String
         Return e.GetString(h, 39810, 28)
     End Function
     Friend Shared Function ªҲ() As String
         Return e.GetString(h, 43872, 76)
     End Function
-    Friend Shared Function ªҳ() As String
+    Friend Shared Function ªҳ_() As String
         Return e.GetString(h, 42232, 6)
     End Function
     Friend Shared Function ªҸ() As String
         Return e.GetString(h, 26882, 122)
     End Function
-    Friend Shared Function ªҹ() As String
+    Friend Shared Function ªҹ_() As String
         Return e.GetString(h, 23132, 42)
     End Function
     Friend Shared Function ªҺ() As String
         Return e.GetString(h, 22066, 58)
     End Function
-    Friend Shared Function ªһ() As String
+    Friend Shared Function ªһ_() As String
         Return e.GetString(h, 67798, 196)
     End Function
     Friend Shared Function ªӘ() As String
@@ -65,13 +65,13 @@ Partial Friend NotInheritable Class ad
     ''' This slice, bytes 1830 through 1847, shares bytes with buj, bug, buk and buo. Editing any
     ''' byte from 1816 through 1859 in h can change several messages at once.
     ''' </summary>
-    Friend Shared Function ªә() As String
+    Friend Shared Function ªә_() As String
         Return e.GetString(h, 1830, 18)
     End Function
     Friend Shared Function ªӨ() As String
         Return e.GetString(h, 14778, 60)
     End Function
-    Friend Shared Function ªө() As String
+    Friend Shared Function ªө_() As String
         Return e.GetString(h, 36156, 194)
     End Function
     Friend Shared Function buf() As String
