@@ -64,7 +64,7 @@ Public Class MetadataColumnsDialog
             Dim result As DialogResult = ExternalFileBrowserDialog.ShowDialog(Me)
             ' The current directory is reset on both cancel and OK, because the file dialog can
             ' change it.
-            If result = Windows.Forms.DialogResult.Cancel Then
+            If result = System.Windows.Forms.DialogResult.Cancel Then
                 System.Environment.CurrentDirectory = TaskManagerBase.CommonUserDataPath()
                 Return
             End If

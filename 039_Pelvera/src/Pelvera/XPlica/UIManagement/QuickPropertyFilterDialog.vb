@@ -34,7 +34,7 @@ Public Class QuickPropertyFilterDialog
             Return
         End If
         ' Closing happens only here, so the early return keeps the dialog open.
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
     End Sub
 End Class
