@@ -1,3 +1,4 @@
 using System.Runtime.CompilerServices;
 
 [assembly: InternalsVisibleTo("Pelvera.Logging.Tests")]
+[assembly: InternalsVisibleTo("Pelvera.Dockit.UI")]

@@ -166,29 +166,29 @@ Namespace Pelvera.Dockit.UIManagement
             MyBase.TaskType = taskType
 
             ' A new list is created for each viewer, so pages are never shared between instances.
-            MyBase._taskActivityPages = New List(Of DMS.Controls.IActivityPageView)
+            MyBase._taskActivityPages = New List(Of Pelvera.DocKIT.Controls.IActivityPageView)
 
             'Task statistics tab
             _taskStatisticsView = New AdvancedActivityPageView(Dialogs.constTaskStatistics)
 
             ' The cast sets Description through the IActivityPageView interface, while BannerText
             ' on the next line is set directly on the advanced view.
-            CType(_taskStatisticsView, DMS.Controls.IActivityPageView).Description = Dialogs.constTaskStatisticsDescription
+            CType(_taskStatisticsView, Pelvera.DocKIT.Controls.IActivityPageView).Description = Dialogs.constTaskStatisticsDescription
             _taskStatisticsView.BannerText = Dialogs.constTaskStatisticsBannerText
 
             _infoIcon = ResizeIcon()
             'detailed filters
             _detailedActivityView = New FilterableActivityPageView(Dialogs.constConflict, taskType)
-            CType(_detailedActivityView, DMS.Controls.IActivityPageView).Description = Dialogs.constConflictDescription
+            CType(_detailedActivityView, Pelvera.DocKIT.Controls.IActivityPageView).Description = Dialogs.constConflictDescription
             _detailedActivityView.BannerText = Dialogs.constConflictBannerText
             ' CType throws an InvalidCastException if the page content is not a DataGridView, so
             ' this constructor requires FilterableActivityPageView to host a grid.
-            _detailedActivityGridView = CType(CType(_detailedActivityView, DMS.Controls.IActivityPageView).ContentView, DataGridView)
+            _detailedActivityGridView = CType(CType(_detailedActivityView, Pelvera.DocKIT.Controls.IActivityPageView).ContentView, DataGridView)
             ' The detailed and errored grids share one CellFormatting handler, so that handler
             ' must work with the column layout of both pages.
             AddHandler _detailedActivityGridView.CellFormatting, AddressOf GridView_Icon_ToolTip
 
-            _detailedActivityFilterCombo = CType(CType(_detailedActivityView, DMS.Controls.IFilterableActivityPageView).FilterControl, ToolStripComboBox)
+            _detailedActivityFilterCombo = CType(CType(_detailedActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).FilterControl, ToolStripComboBox)
             AddHandler _detailedActivityFilterCombo.SelectedIndexChanged, AddressOf DetailedFilter_SelectionCommitChanged
             ' The handler is attached before this assignment, so setting index 0 raises
             ' SelectedIndexChanged during construction whenever the combo was not already at 0.
@@ -196,44 +196,44 @@ Namespace Pelvera.Dockit.UIManagement
             ' column.
             _detailedActivityFilterCombo.SelectedIndex = 0
 
-            _detailedErrorActivityFilterCheckbox = CType(CType(_detailedActivityView, DMS.Controls.IFilterableActivityPageView).ErrorControl, ToolStripButton)
+            _detailedErrorActivityFilterCheckbox = CType(CType(_detailedActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).ErrorControl, ToolStripButton)
             ' All four detailed toggle buttons share one CheckedChanged handler, so a change to
             ' any of the buttons goes through the same code path.
             AddHandler _detailedErrorActivityFilterCheckbox.CheckedChanged, AddressOf ViewDetailedFilter_CheckedChanged
 
-            _detailedWarningActivityFilterCheckbox = CType(CType(_detailedActivityView, DMS.Controls.IFilterableActivityPageView).WarningControl, ToolStripButton)
+            _detailedWarningActivityFilterCheckbox = CType(CType(_detailedActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).WarningControl, ToolStripButton)
             AddHandler _detailedWarningActivityFilterCheckbox.CheckedChanged, AddressOf ViewDetailedFilter_CheckedChanged
 
-            _detailedSuccessActivityFilterCheckbox = CType(CType(_detailedActivityView, DMS.Controls.IFilterableActivityPageView).SuccessControl, ToolStripButton)
+            _detailedSuccessActivityFilterCheckbox = CType(CType(_detailedActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).SuccessControl, ToolStripButton)
             AddHandler _detailedSuccessActivityFilterCheckbox.CheckedChanged, AddressOf ViewDetailedFilter_CheckedChanged
 
-            _detailedIgnoredActivityFilterCheckbox = CType(CType(_detailedActivityView, DMS.Controls.IFilterableActivityPageView).IgnoredControl, ToolStripButton)
+            _detailedIgnoredActivityFilterCheckbox = CType(CType(_detailedActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).IgnoredControl, ToolStripButton)
             AddHandler _detailedIgnoredActivityFilterCheckbox.CheckedChanged, AddressOf ViewDetailedFilter_CheckedChanged
 
             'Error filters
             _errorActivityView = New FilterableActivityPageView(Dialogs.constErrored, taskType)
-            CType(_errorActivityView, DMS.Controls.IActivityPageView).Description = Dialogs.constErroredDescription
+            CType(_errorActivityView, Pelvera.DocKIT.Controls.IActivityPageView).Description = Dialogs.constErroredDescription
             _errorActivityView.BannerText = Dialogs.constErroredBannerText
-            _errorActivityGridView = CType(CType(_errorActivityView, DMS.Controls.IActivityPageView).ContentView, DataGridView)
+            _errorActivityGridView = CType(CType(_errorActivityView, Pelvera.DocKIT.Controls.IActivityPageView).ContentView, DataGridView)
             AddHandler _errorActivityGridView.CellFormatting, AddressOf GridView_Icon_ToolTip
-            _errorActivityFilterCombo = CType(CType(_errorActivityView, DMS.Controls.IFilterableActivityPageView).FilterControl, ToolStripComboBox)
+            _errorActivityFilterCombo = CType(CType(_errorActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).FilterControl, ToolStripComboBox)
             AddHandler _errorActivityFilterCombo.SelectedIndexChanged, AddressOf ErrorFilter_SelectionCommitChanged
             ' As on the detailed page, the handler is attached first, so this initial selection
             ' can raise SelectedIndexChanged while the viewer is still being constructed.
             _errorActivityFilterCombo.SelectedIndex = 0
 
-            _erroredActivityFilterCheckbox = CType(CType(_errorActivityView, DMS.Controls.IFilterableActivityPageView).ErrorControl, ToolStripButton)
+            _erroredActivityFilterCheckbox = CType(CType(_errorActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).ErrorControl, ToolStripButton)
             ' The four toggle buttons on the errored page share one handler, which is separate
             ' from the one used by the detailed page.
             AddHandler _erroredActivityFilterCheckbox.CheckedChanged, AddressOf ViewErroredFilter_CheckedChanged
 
-            _erroredWarningActivityFilterCheckbox = CType(CType(_errorActivityView, DMS.Controls.IFilterableActivityPageView).WarningControl, ToolStripButton)
+            _erroredWarningActivityFilterCheckbox = CType(CType(_errorActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).WarningControl, ToolStripButton)
             AddHandler _erroredWarningActivityFilterCheckbox.CheckedChanged, AddressOf ViewErroredFilter_CheckedChanged
 
-            _erroredIgnoredActivityFilterCheckbox = CType(CType(_errorActivityView, DMS.Controls.IFilterableActivityPageView).IgnoredControl, ToolStripButton)
+            _erroredIgnoredActivityFilterCheckbox = CType(CType(_errorActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).IgnoredControl, ToolStripButton)
             AddHandler _erroredIgnoredActivityFilterCheckbox.CheckedChanged, AddressOf ViewErroredFilter_CheckedChanged
 
-            _erroredSuccessActivityFilterCheckbox = CType(CType(_errorActivityView, DMS.Controls.IFilterableActivityPageView).SuccessControl, ToolStripButton)
+            _erroredSuccessActivityFilterCheckbox = CType(CType(_errorActivityView, Pelvera.DocKIT.Controls.IFilterableActivityPageView).SuccessControl, ToolStripButton)
             AddHandler _erroredSuccessActivityFilterCheckbox.CheckedChanged, AddressOf ViewErroredFilter_CheckedChanged
 
             'Settings page

@@ -12,7 +12,7 @@ Namespace Pelvera.Dockit.UIManagement
 ''' profiles from an older settings location into the folders used by TaskManager.
 ''' </summary>
 Public Class TaskUpgrader
-    Implements ITaskUpgrader
+    Implements DMS.ITaskUpgrader
     ''' <summary>
     ''' Holds one row per upgraded task. The caller must assign it before any upgrade call, since
     ''' rows are added without a null check.

@@ -1,7 +1,7 @@
 Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.DMS.Controls
-Imports Pelvera.DMS.Configuration
+Imports Pelvera.DocKIT.Configuration
 Imports Pelvera.Windows.Application
 
 Namespace Pelvera.Dockit.UIManagement.Dialogs

@@ -23,7 +23,7 @@ Public Class CopyTemplateDialog
     Private _templateManager As MappingSettings
     Private _permissionsMappingManager As PermissionsMappingSettings
     Private _isColumnMappingTemplate As Boolean = True
-    Private _characterMapping As DMS.CharacterMapping
+    Private _characterMapping As Pelvera.DocKIT.CharacterMapping
     Private _index As Integer
 
 #End Region
@@ -90,7 +90,7 @@ Public Class CopyTemplateDialog
         ElseIf _index = 3 Then
             _permissionsMappingManager = PermissionsMappingSettings.CreateInstance("", False, False, False)
         Else
-            _characterMapping = New DMS.CharacterMapping(False)
+            _characterMapping = New Pelvera.DocKIT.CharacterMapping(False)
         End If
 
         If newTemplateName.Length = 0 Then

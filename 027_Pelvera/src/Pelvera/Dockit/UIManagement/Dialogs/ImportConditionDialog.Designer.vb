@@ -38,7 +38,7 @@ Partial Class ImportConditionDialog
         Me.Label4 = New System.Windows.Forms.Label()
         Me.AllFoldersRadioButton = New System.Windows.Forms.RadioButton()
         Me.SelectedFoldersRadioButton = New System.Windows.Forms.RadioButton()
-        Me.gcbFieldcombo = New Pelvera.DMS.Controls.GroupingCombobox()
+        Me.gcbFieldcombo = New Pelvera.DocKIT.Controls.GroupingCombobox()
         Me.ValuePanel = New System.Windows.Forms.Panel()
         Me.ValueCombo = New System.Windows.Forms.ComboBox()
         Me.ValueText = New System.Windows.Forms.TextBox()
@@ -527,7 +527,7 @@ Partial Class ImportConditionDialog
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents AdvancedFilterImageList As System.Windows.Forms.ImageList
     Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
-    Friend WithEvents gcbFieldcombo As Pelvera.DMS.Controls.GroupingCombobox
+    Friend WithEvents gcbFieldcombo As Pelvera.DocKIT.Controls.GroupingCombobox
     Friend WithEvents PanelApplyCondition As System.Windows.Forms.Panel
     Friend WithEvents LevelTextBox As System.Windows.Forms.TextBox
     Friend WithEvents Label4 As System.Windows.Forms.Label

@@ -296,8 +296,8 @@ Public Class MoveItemsDialog
     Private Delegate Sub EnableEndTaskCallBack(ByVal bEnabled As Boolean)
     Private Delegate Sub ChangeProgressBarStyleCallBack(ByVal style As System.Windows.Forms.ProgressBarStyle)
 
-    Public WriteOnly Property TaskRunnerEventSource() As Pelvera.DMS.TaskRunnerStatusUpdateEventSource
-        Set(ByVal Value As Pelvera.DMS.TaskRunnerStatusUpdateEventSource)
+    Public WriteOnly Property TaskRunnerEventSource() As Pelvera.DocKIT.TaskRunnerStatusUpdateEventSource
+        Set(ByVal Value As Pelvera.DocKIT.TaskRunnerStatusUpdateEventSource)
             eventSource = Value
         End Set
     End Property
@@ -312,7 +312,7 @@ Public Class MoveItemsDialog
         End If
     End Sub
 
-    Private Sub eventSource_TaskRunnerStatusUpdate(ByVal sender As Object, ByVal e As Pelvera.DMS.TaskRunnerStatusUpdateEventArgs) Handles eventSource.TaskRunnerStatusUpdate
+    Private Sub eventSource_TaskRunnerStatusUpdate(ByVal sender As Object, ByVal e As Pelvera.DocKIT.TaskRunnerStatusUpdateEventArgs) Handles eventSource.TaskRunnerStatusUpdate
         Try
             ActionLabel.Text = e.ActionName
             ' ProgressBar.Value throws outside its range (0 to 100 by default). Errors here are
@@ -330,7 +330,7 @@ Public Class MoveItemsDialog
     ''' Runs on the worker thread started by OKButton_Click, never on the UI thread.
     ''' </summary>
     Private Sub MoveProcess()
-        Dim ieModule As Pelvera.DMS.ITaskRunner = Nothing
+        Dim ieModule As Pelvera.DocKIT.ITaskRunner = Nothing
         Dim moveProcessInstance As Dockit.Importing.ProcessManagement.IMoveFile = Nothing
         ' Set to -1, which matches neither the canceled nor the complete result. A failure before
         ' MoveProcess returns therefore ends with an empty action text.
@@ -396,7 +396,7 @@ Public Class MoveItemsDialog
     End Sub
 #End Region
 
-    Private WithEvents eventSource As Pelvera.DMS.TaskRunnerStatusUpdateEventSource
+    Private WithEvents eventSource As Pelvera.DocKIT.TaskRunnerStatusUpdateEventSource
 
     Private Sub OpenActivityLogButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenActivityLogButton.Click
         Try

@@ -10,7 +10,7 @@ Public Class SaveTemplateDialog
     Private _destinationName As String
     Private _userName As String
     Private _password As String
-    Private _templateManager As Pelvera.DMS.Controls.MappingSettings
+    Private _templateManager As Pelvera.DocKIT.Controls.MappingSettings
 
 #End Region
 
@@ -44,7 +44,7 @@ Public Class SaveTemplateDialog
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Dim Result As Boolean = False
         Dim Name As String = txtDestinationName.Text.Trim()
-        _templateManager = Pelvera.DMS.Controls.MappingSettings.CreateInstance("", False)
+        _templateManager = Pelvera.DocKIT.Controls.MappingSettings.CreateInstance("", False)
         ' The text is trimmed first, so a name of only spaces counts as empty.
         If Name.Length = 0 Then
             MessageBox.Show(My.Resources.TEMPLATENAME_VALIDATIONERROR, My.Resources.MseasyTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -56,7 +56,7 @@ Public Class SaveTemplateDialog
             MessageBox.Show(Me, String.Format(My.Resources.INVALIDFILENAME, "Default"), My.Resources.MseasyTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ' Checked against existing templates only after every rule above passes.
-            If (Pelvera.DMS.Controls.MappingSettings.IsTemplateExists(Name, False) = True) Then
+            If (Pelvera.DocKIT.Controls.MappingSettings.IsTemplateExists(Name, False) = True) Then
                 MessageBox.Show(My.Resources.DUPLICATENAME_ERROR + Name + My.Resources.SUFFIX, _
                My.Resources.MseasyTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else

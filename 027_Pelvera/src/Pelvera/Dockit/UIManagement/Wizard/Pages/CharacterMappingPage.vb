@@ -23,7 +23,7 @@ Friend Class CharacterMappingPage
             ' releases the lock, even when loading fails.
             GridView.LockWindowUpdate(Handle)
             m_TaskSettings = CType(Navigator, IFilesystemImportToLibrary).Tasksettings()
-            Dim objCharMapping As New Pelvera.DMS.CharacterMapping(False)
+            Dim objCharMapping As New Pelvera.DocKIT.CharacterMapping(False)
             cboFileOptions.Items.Clear()
             cboFolderOptions.Items.Clear()
             ' Index 0 is always the resource entry for no profile, so profile names start at index

@@ -26,7 +26,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
             Try
                 If (_OffWindowUpdate = True) And (_isTemplatSelection = False) Then
                     Dim selectedColumn As New GroupingColumns
-                    Dim combo = CType(sender, Pelvera.DMS.Controls.GroupingCombobox)
+                    Dim combo = CType(sender, Pelvera.DocKIT.Controls.GroupingCombobox)
                     ' The position in ControlPanel is passed to LoadAllComboColumns, so this combo
                     ' is skipped during the general restore and then set to the chosen formula
                     ' below.
@@ -83,15 +83,15 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                                         ' Setting SelectedItem raises SelectedIndexChanged.
                                         ' Detaching first stops this handler from running again
                                         ' and reopening the builder.
-                                        RemoveHandler CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).SelectedIndexChanged, AddressOf OnSelectionChanged
-                                        CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).SelectedItem = selectedColumn
-                                        CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).HighlightIndex = CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).Items.IndexOf(selectedColumn)
+                                        RemoveHandler CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).SelectedIndexChanged, AddressOf OnSelectionChanged
+                                        CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).SelectedItem = selectedColumn
+                                        CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).HighlightIndex = CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).Items.IndexOf(selectedColumn)
                                     Catch ex As Exception
                                     End Try
                                 Finally
                                     ' The handler is reattached in Finally, so it is restored even
                                     ' when the selection could not be set.
-                                    AddHandler CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).SelectedIndexChanged, AddressOf OnSelectionChanged
+                                    AddHandler CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).SelectedIndexChanged, AddressOf OnSelectionChanged
                                 End Try
                             Else
                                 ' The builder was cancelled. The previous entry is reselected, or
@@ -99,19 +99,19 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                                 ' was empty or the placeholder.
                                 Try
                                     Try
-                                        RemoveHandler CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).SelectedIndexChanged, AddressOf OnSelectionChanged
+                                        RemoveHandler CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).SelectedIndexChanged, AddressOf OnSelectionChanged
                                         If Not String.IsNullOrEmpty(currentColumn.Display) And Not String.Equals(currentColumn.Display, Dialogs.Resources.ComboIndex.FormulaItem, StringComparison.InvariantCultureIgnoreCase) Then
-                                            CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).SelectedItem = currentColumn
-                                            CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).HighlightIndex = CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).Items.IndexOf(currentColumn)
+                                            CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).SelectedItem = currentColumn
+                                            CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).HighlightIndex = CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).Items.IndexOf(currentColumn)
                                         Else
-                                            Dim cbo As Pelvera.DMS.Controls.GroupingCombobox = CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox)
+                                            Dim cbo As Pelvera.DocKIT.Controls.GroupingCombobox = CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox)
                                             Dim itemIndex = From z In _columnCollection Where z.Display = "" And z.Group = "" Select z
                                             cbo.SelectedItem = itemIndex.FirstOrDefault()
                                         End If
                                     Catch ex As Exception
                                     End Try
                                 Finally
-                                    AddHandler CType(ControlPanel.Controls(index), Pelvera.DMS.Controls.GroupingCombobox).SelectedIndexChanged, AddressOf OnSelectionChanged
+                                    AddHandler CType(ControlPanel.Controls(index), Pelvera.DocKIT.Controls.GroupingCombobox).SelectedIndexChanged, AddressOf OnSelectionChanged
                                 End Try
                             End If
                         End If
@@ -137,7 +137,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
             Try
                 If (_OffWindowUpdate = True) And (_isTemplatSelection = False) Then
                     Dim selectedColumn As New GroupingColumns
-                    Dim combo = CType(sender, Pelvera.DMS.Controls.GroupingCombobox)
+                    Dim combo = CType(sender, Pelvera.DocKIT.Controls.GroupingCombobox)
                     If (Not combo Is Nothing) AndAlso (Not CType(combo, ComboBox).SelectedItem Is Nothing) Then
                         Dim currentColumn = CType(CType(combo, ComboBox).SelectedItem, GroupingColumns)
                         If (Not currentColumn Is Nothing) And (String.Equals(currentColumn.Group, Dialogs.Resources.ComboIndex.Constant, StringComparison.InvariantCultureIgnoreCase)) Then
@@ -179,7 +179,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                                     Try
                                         RemoveHandler CType(combo, ComboBox).SelectedIndexChanged, AddressOf OnContenttypeSelectionChanged
                                         CType(combo, ComboBox).SelectedItem = selectedColumn
-                                        CType(combo, Pelvera.DMS.Controls.GroupingCombobox).HighlightIndex = CType(combo, ComboBox).Items.IndexOf(selectedColumn)
+                                        CType(combo, Pelvera.DocKIT.Controls.GroupingCombobox).HighlightIndex = CType(combo, ComboBox).Items.IndexOf(selectedColumn)
                                     Catch ex As Exception
                                     End Try
                                 Finally
@@ -193,9 +193,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                                     RemoveHandler CType(combo, ComboBox).SelectedIndexChanged, AddressOf OnContenttypeSelectionChanged
                                     If Not String.IsNullOrEmpty(currentColumn.Display) And Not String.Equals(currentColumn.Display, Dialogs.Resources.ComboIndex.FormulaItem, StringComparison.InvariantCultureIgnoreCase) Then
                                         CType(combo, ComboBox).SelectedItem = currentColumn
-                                        CType(combo, Pelvera.DMS.Controls.GroupingCombobox).HighlightIndex = CType(combo, ComboBox).Items.IndexOf(currentColumn)
+                                        CType(combo, Pelvera.DocKIT.Controls.GroupingCombobox).HighlightIndex = CType(combo, ComboBox).Items.IndexOf(currentColumn)
                                     Else
-                                        Dim cbo As Pelvera.DMS.Controls.GroupingCombobox = combo
+                                        Dim cbo As Pelvera.DocKIT.Controls.GroupingCombobox = combo
                                         Dim itemIndex = From z In _columnCollection Where z.Display = "" And z.Group = "" Select z
                                         CType(cbo, ComboBox).SelectedItem = itemIndex.FirstOrDefault()
                                     End If
@@ -223,8 +223,8 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
         Private Sub LoadAllComboColumns(ByVal selectedindex As Integer)
             For Each itm As Control In ControlPanel.Controls
                 Dim objcolumn As String = String.Empty
-                If TypeOf itm Is Pelvera.DMS.Controls.GroupingCombobox Then
-                    Dim cbo = CType(itm, Pelvera.DMS.Controls.GroupingCombobox)
+                If TypeOf itm Is Pelvera.DocKIT.Controls.GroupingCombobox Then
+                    Dim cbo = CType(itm, Pelvera.DocKIT.Controls.GroupingCombobox)
                     Try
                         ' The selection and text are captured before rebinding, because assigning
                         ' DataSource replaces both.
@@ -256,7 +256,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
                         ' On any failure for one combo, the error is logged, its earlier text is
                         ' put back, and the loop continues with the next control.
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(Dialogs.Resources.Button.Wizard, Dialogs.Resources.ErrMsg.LoadComboColumnsGroupingColumnMappingPage, ex.Message)
-                        If Not cbo Is Nothing AndAlso TypeOf cbo Is Pelvera.DMS.Controls.GroupingCombobox Then
+                        If Not cbo Is Nothing AndAlso TypeOf cbo Is Pelvera.DocKIT.Controls.GroupingCombobox Then
                             CType(cbo, ComboBox).Text = objcolumn
                         End If
                     End Try

@@ -148,7 +148,7 @@ Partial Public Class ColumnMappingPage
     Private Sub SaveColumnMappingTemplate(ByVal templateName As String)
         Try
             _mappingSettings = MappingSettings.CreateInstance(templateName, False)
-            CType(_mappingSettings, Pelvera.DMS.MappingBase).TemplateName = templateName
+            CType(_mappingSettings, Pelvera.DocKIT.MappingBase).TemplateName = templateName
             _columnMappingList = _mappingSettings.ColumnMapping.Columns
             _columnMappingList.Clear()
             Dim selectedColumnName = CType((CType(Me.ControlPanel.Controls(0), GroupingCombobox).SelectedItem), GroupingColumns)

@@ -178,7 +178,7 @@ Partial Public Class ColumnMappingPage
 
 #Region " Controls - Mapping Template Dropdown /Save As  /  EventHandling "
 
-    Dim _columnMappingList As New List(Of Pelvera.DMS.Controls.MappingColumns)
+    Dim _columnMappingList As New List(Of Pelvera.DocKIT.Controls.MappingColumns)
     Dim _mappedColumnsList As New List(Of ColumnInfo)
 
     Dim _isTemplatSelection As Boolean = False

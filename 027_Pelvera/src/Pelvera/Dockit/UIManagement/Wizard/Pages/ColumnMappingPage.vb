@@ -65,8 +65,8 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
             Me.ContenttypeGroupBox = New System.Windows.Forms.GroupBox()
             Me.GroupBox1 = New System.Windows.Forms.GroupBox()
             Me.Label2 = New System.Windows.Forms.Label()
-            Me.cboFolderContentType = New Pelvera.DMS.Controls.GroupingCombobox()
-            Me.CboDocumentContentType = New Pelvera.DMS.Controls.GroupingCombobox()
+            Me.cboFolderContentType = New Pelvera.DocKIT.Controls.GroupingCombobox()
+            Me.CboDocumentContentType = New Pelvera.DocKIT.Controls.GroupingCombobox()
             Me.DocumentLabel = New System.Windows.Forms.Label()
             Me.FolderLabel = New System.Windows.Forms.Label()
             CType(Me.FormViewError, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -375,8 +375,8 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
         Friend WithEvents ContenttypeGroupBox As System.Windows.Forms.GroupBox
         Friend WithEvents DocumentLabel As System.Windows.Forms.Label
         Friend WithEvents FolderLabel As System.Windows.Forms.Label
-        Friend WithEvents cboFolderContentType As Pelvera.DMS.Controls.GroupingCombobox
-        Friend WithEvents CboDocumentContentType As Pelvera.DMS.Controls.GroupingCombobox
+        Friend WithEvents cboFolderContentType As Pelvera.DocKIT.Controls.GroupingCombobox
+        Friend WithEvents CboDocumentContentType As Pelvera.DocKIT.Controls.GroupingCombobox
         Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
         Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
         Friend WithEvents Label2 As System.Windows.Forms.Label
@@ -384,9 +384,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
 #Region "Class Level Declarations"
 
         Private m_TaskSettings As Pelvera.Dockit.Importing.Model.TaskSettings
-        Private _mappingSettings As Pelvera.DMS.Controls.MappingSettings
-        Private _templateManager As Pelvera.DMS.Controls.MappingSettings
-        Private _columnmanager As Pelvera.DMS.Controls.ColumnManagerSettings
+        Private _mappingSettings As Pelvera.DocKIT.Controls.MappingSettings
+        Private _templateManager As Pelvera.DocKIT.Controls.MappingSettings
+        Private _columnmanager As Pelvera.DocKIT.Controls.ColumnManagerSettings
         Private _ResetMode As Boolean
         Private Const METADATA_FILE As String = "Metadata File"
         ''' <summary>
@@ -404,7 +404,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
         ''' These four fields are not WithEvents, so Handles clauses cannot bind to them. Their
         ''' events must be wired with AddHandler for each instance created.
         ''' </summary>
-        Private cboSourceColumns As Pelvera.DMS.Controls.GroupingCombobox
+        Private cboSourceColumns As Pelvera.DocKIT.Controls.GroupingCombobox
         Private cboTargetColumns As ComboBox
         Private txtAlternateValue As TextBox
         Private btnUpdater As Button

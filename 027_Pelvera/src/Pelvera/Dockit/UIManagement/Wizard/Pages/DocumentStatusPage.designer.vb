@@ -1,6 +1,6 @@
 Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
 Partial Class DocumentStatusPage
-    Inherits Pelvera.DMS.Controls.Page
+    Inherits Pelvera.DocKIT.Controls.Page
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -5,7 +5,7 @@ Imports Pelvera.DMS
 
 Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
 Friend Class DocumentStatusPage
-    Inherits Pelvera.DMS.Controls.Page
+    Inherits Pelvera.DocKIT.Controls.Page
     Dim _fileOptions As FileOptions
     Dim _taskSettings As TaskSettings
     Friend Sub New(ByVal settings As TaskSettings)

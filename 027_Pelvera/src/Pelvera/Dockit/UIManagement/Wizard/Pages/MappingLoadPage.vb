@@ -779,7 +779,7 @@ Public Class MappingLoadPage
     ''' their work while it is set.
     ''' </summary>
     Private _isDuringEventFired As Boolean = False
-    Private _mappingSettings As Pelvera.DMS.Controls.MappingSettings
+    Private _mappingSettings As Pelvera.DocKIT.Controls.MappingSettings
     ''' <summary>
     ''' Inputs for the extraction process; they must be set before each StartProcess(bo.Ю()).
     ''' </summary>

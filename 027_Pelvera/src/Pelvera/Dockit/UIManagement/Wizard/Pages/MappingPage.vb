@@ -21,7 +21,7 @@ Friend Class MappingPage
 #Region " Private Members "
     Private m_TaskSettings As TaskSettings
     Private WithEvents processStatusUpdater As New ProcessStatusUpdater(False)
-    Private _mappingSettings As Pelvera.DMS.Controls.MappingSettings
+    Private _mappingSettings As Pelvera.DocKIT.Controls.MappingSettings
     ''' <summary>
     ''' Set once in the constructor; update tasks hide the permission section and Save leaves the
     ''' permission settings untouched.

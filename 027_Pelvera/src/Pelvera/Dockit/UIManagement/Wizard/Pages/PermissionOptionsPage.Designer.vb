@@ -1,7 +1,7 @@
 Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class PermissionOptionsPage
-    Inherits Pelvera.DMS.Controls.Page
+    Inherits Pelvera.DocKIT.Controls.Page
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

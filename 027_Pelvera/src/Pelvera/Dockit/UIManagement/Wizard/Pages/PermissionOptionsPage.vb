@@ -7,7 +7,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
 ''' Wizard page that loads and saves the permission-mapping options held in the shared TaskSettings.
 ''' </summary>
 Friend Class PermissionOptionsPage
-    Inherits Pelvera.DMS.Controls.Page
+    Inherits Pelvera.DocKIT.Controls.Page
 
     Private m_TaskSettings As TaskSettings
 

@@ -2,7 +2,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
 
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Class ReimportFilterPage
-        Inherits Pelvera.DMS.Controls.Page
+        Inherits Pelvera.DocKIT.Controls.Page
 
         'Overrides dispose to clean up the component list.
         <System.Diagnostics.DebuggerNonUserCode()> _
