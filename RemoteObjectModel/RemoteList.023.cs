@@ -4,9 +4,11 @@
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
+using System.IO;
 using System.Linq;
 using System.Net;
 using Microsoft.SharePoint.Client;
+using Microsoft.SharePoint.Client.Taxonomy;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
@@ -79,6 +81,28 @@ namespace Pelvera.DocKIT.AllList.Updating
             return _list.EnableAttachments;
         }
 
+        /// <summary>Whether values that a choice field or term set lacks are added to it (the task's fill-in setting).</summary>
+        public void SetButtonSettings(FillInFieldAppendType fillInFieldAppend)
+        {
+            FillInFieldAppend = fillInFieldAppend;
+        }
+
+        internal FillInFieldAppendType FillInFieldAppend { get; private set; } = FillInFieldAppendType.UseSharePointDefault;
+
+        /// <summary>A new value is added to the field when the task says so, or, by SharePoint's default, when the field allows fill-in values.</summary>
+        internal bool AddsNewValues(bool fieldAllowsFillIn)
+        {
+            switch (FillInFieldAppend)
+            {
+                case FillInFieldAppendType.AlwaysAddNewValues:
+                    return true;
+                case FillInFieldAppendType.DoNotAddNewValues:
+                    return false;
+                default:
+                    return fieldAllowsFillIn;
+            }
+        }
+
         public RemoteFolder GetRootFolder()
         {
             return new RemoteFolder(this, GetServerRelativeUrl());
@@ -89,9 +113,18 @@ namespace Pelvera.DocKIT.AllList.Updating
         {
             string path = (folderPath ?? string.Empty).Trim().TrimEnd('/');
             string root = GetServerRelativeUrl();
+            // A path below the list's web ("/Lists/Tasks/A", as RemoteFolder.RelativeUrl gives it) gets the
+            // web's URL in front; any other path is taken as relative to the list.
+            string web = new RemoteWeb(_context.Web).GetRelativeUrl();
+            string listBelowWeb = root.Substring(web.Length);
             if (path.Length == 0)
                 path = root;
-            else if (!path.StartsWith(root, StringComparison.OrdinalIgnoreCase))
+            else if (path.StartsWith(root, StringComparison.OrdinalIgnoreCase))
+            {
+            }
+            else if (web.Length > 0 && (string.Equals(path, listBelowWeb, StringComparison.OrdinalIgnoreCase) || path.StartsWith(listBelowWeb + "/", StringComparison.OrdinalIgnoreCase)))
+                path = web + path;
+            else
                 path = root + "/" + path.TrimStart('/');
             return new RemoteFolder(this, path);
         }
@@ -187,11 +220,17 @@ namespace Pelvera.DocKIT.AllList.Updating
             return true;
         }
 
+        /// <summary>A new item in this folder, not yet in the list: SetMetadata creates it.</summary>
+        public RemoteItem GetFolderItem()
+        {
+            return new RemoteItem(_list, _url);
+        }
+
         /// <summary>
         /// The folder's own list item. The list's root folder has none: for it, a new item in the root
         /// folder, which SetMetadata creates.
         /// </summary>
-        public RemoteItem GetFolderItem()
+        private RemoteItem GetOwnItem()
         {
             if (string.Equals(_url, _list.GetServerRelativeUrl(), StringComparison.OrdinalIgnoreCase))
                 return new RemoteItem(_list, _url);
@@ -233,7 +272,7 @@ namespace Pelvera.DocKIT.AllList.Updating
         /// <summary>Writes Metadata to the folder's list item; false with the message when that fails.</summary>
         public bool SetMetadata(ref string exceptionMessage)
         {
-            RemoteItem item = GetFolderItem();
+            RemoteItem item = GetOwnItem();
             if (item == null)
                 return true;
             foreach (KeyValuePair<string, string> value in Metadata)
@@ -328,6 +367,12 @@ namespace Pelvera.DocKIT.AllList.Updating
             return _list;
         }
 
+        /// <summary>The item's field values by internal name (none for an item not yet in the list).</summary>
+        public Dictionary<string, object> GetFieldValues()
+        {
+            return _item == null ? new Dictionary<string, object>() : _item.FieldValues;
+        }
+
         public RemoteAttachmentCollection GetAttachmentCollection()
         {
             return new RemoteAttachmentCollection(_list, _item);
@@ -352,6 +397,21 @@ namespace Pelvera.DocKIT.AllList.Updating
                     }
                     if (_item == null)
                         _item = _list.List.AddItem(new ListItemCreationInformation { FolderUrl = _newItemFolderUrl });
+                    TaxonomyField taxonomyField = field as TaxonomyField;
+                    if (taxonomyField != null && !string.IsNullOrEmpty(value.Value))
+                    {
+                        TaxonomyFieldValue term = ResolveTerm(taxonomyField, value.Value.Trim());
+                        if (term == null)
+                        {
+                            exceptionMessage = value.Key + ": " + value.Value;
+                            return false;
+                        }
+                        taxonomyField.SetFieldValueByValue(_item, term);
+                        continue;
+                    }
+                    FieldMultiChoice choiceField = field as FieldMultiChoice;
+                    if (choiceField != null && !string.IsNullOrEmpty(value.Value))
+                        AddMissingChoices(choiceField, value.Value);
                     _item[field.InternalName] = value.Value;
                 }
                 _item.Update();
@@ -363,6 +423,49 @@ namespace Pelvera.DocKIT.AllList.Updating
             {
                 exceptionMessage = ex.Message;
                 return false;
+            }
+        }
+
+        /// <summary>
+        /// The term of the field's term set whose label is the value. A label that the term set lacks is added
+        /// as a new term where the task's fill-in setting (or an open term set) allows it, else null.
+        /// </summary>
+        private TaxonomyFieldValue ResolveTerm(TaxonomyField field, string label)
+        {
+            TermStore store = TaxonomySession.GetTaxonomySession(_list.Context).GetDefaultSiteCollectionTermStore();
+            TermSet termSet = store.GetTermSet(field.TermSetId);
+            TermCollection terms = termSet.GetTerms(new LabelMatchInformation(_list.Context) { TermLabel = label, StringMatchOption = StringMatchOption.ExactMatch, TrimUnavailable = true });
+            _list.Context.Load(terms);
+            _list.Context.ExecuteQuery();
+            Term term = terms.FirstOrDefault();
+            if (term == null)
+            {
+                if (!_list.AddsNewValues(field.Open))
+                    return null;
+                term = termSet.CreateTerm(label, 1033, Guid.NewGuid());
+                _list.Context.ExecuteQuery();
+            }
+            return new TaxonomyFieldValue { Label = label, TermGuid = term.Id.ToString() };
+        }
+
+        /// <summary>Adds to the choice field the values (";#"-separated for several) that it lacks, where the task's fill-in setting allows it.</summary>
+        private void AddMissingChoices(FieldMultiChoice field, string value)
+        {
+            List<string> choices = new List<string>(field.Choices ?? new string[0]);
+            bool added = false;
+            foreach (string part in value.Split(new[] { ";#" }, StringSplitOptions.RemoveEmptyEntries))
+            {
+                string choice = part.Trim();
+                if (choice.Length > 0 && !choices.Contains(choice, StringComparer.OrdinalIgnoreCase) && _list.AddsNewValues(field.FillInChoice))
+                {
+                    choices.Add(choice);
+                    added = true;
+                }
+            }
+            if (added)
+            {
+                field.Choices = choices.ToArray();
+                field.Update();
             }
         }
 
@@ -394,6 +497,21 @@ namespace Pelvera.DocKIT.AllList.Updating
         public ReadOnlyCollection<string> GetAttachments()
         {
             return new ReadOnlyCollection<string>(_item.AttachmentFiles.Select(a => a.FileName).ToList());
+        }
+
+        /// <summary>Adds the content as an attachment of that name; returns an error message, empty on success.</summary>
+        public string Add(string fileName, Stream content)
+        {
+            try
+            {
+                _item.AttachmentFiles.Add(new AttachmentCreationInformation { FileName = fileName, ContentStream = content });
+                _list.Context.ExecuteQuery();
+                return string.Empty;
+            }
+            catch (Exception ex)
+            {
+                return ex.Message;
+            }
         }
 
         /// <summary>Deletes the named attachment; returns an error message, empty on success.</summary>

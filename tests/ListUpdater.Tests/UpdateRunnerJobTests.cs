@@ -18,11 +18,17 @@ namespace ListUpdater.Tests
     /// </summary>
     public class UpdateRunnerJobTests
     {
-        private const string SiteUrl = "http://127.0.0.1/sites/updater";
+        internal const string SiteUrl = "http://127.0.0.1/sites/updater";
         private const string TaskName = "UpdateContacts";
 
         /// <summary>A list Contacts with a Status column and two items (IDs 1 and 2), and a saved batch task over it.</summary>
         private static void PrepareTask(DataRoot root, string batchCsv)
+        {
+            PrepareTask(root, batchCsv, null);
+        }
+
+        /// <summary>As above; configure sets the task's options before it is saved.</summary>
+        internal static void PrepareTask(DataRoot root, string batchCsv, Action<TaskSettings> configure)
         {
             Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Path.Combine(root.Path, "sp"));
             var web = SiteStore.EnsureWeb(SiteUrl, "Updater", "TEST\\admin");
@@ -51,10 +57,12 @@ namespace ListUpdater.Tests
             task.Lookup.MetadataFile = batchFile;
             task.Metadata.ItemAction = ItemActionOptions.Update;
             task.Paginate = true;
+            if (configure != null)
+                configure(task);
             Assert.True(task.Save(true));
         }
 
-        private static string StatusOf(int id)
+        internal static string StatusOf(int id)
         {
             using (var context = new ClientContext(SiteUrl))
             {
@@ -65,7 +73,7 @@ namespace ListUpdater.Tests
             }
         }
 
-        private static RunTaskResult Run(DataRoot root)
+        internal static RunTaskResult Run(DataRoot root)
         {
             var runner = new UpdateRunner(TaskName, ListManagement.AllListUpdatingBatchMode, null, SPAuthenticationMode.Windows);
             Assert.True(runner.CreateTaskActivityPersistance(root.Path));

@@ -27,8 +27,9 @@ namespace Pelvera.DocKIT.AllList.Updating
 
         public static class XmlAttributeParameter
         {
-            public static string BackWardSlash => nameof(BackWardSlash);
-            public static string WebRelativeUrl => nameof(WebRelativeUrl);
+            // The separators of local paths and of web URLs, as their names say: not texts of the string table.
+            public static string BackWardSlash => "\\";
+            public static string WebRelativeUrl => "/";
             public static string dirParam => nameof(dirParam);
             public static string strDeletingAttachments => nameof(strDeletingAttachments);
             public static string strTemp => nameof(strTemp);
@@ -48,6 +49,7 @@ namespace Pelvera.DocKIT.AllList.Updating
 
         public sealed class BatchFileFieldsTable
         {
+            public string New_Folder => nameof(New_Folder);
             public SubCategoryInstructionOptionValuesTable SubCategoryInstructionOptionValues { get; } = new SubCategoryInstructionOptionValuesTable();
         }
 

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.Globalization;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Text;
 using Pelvera.DMS;
@@ -16,7 +17,7 @@ namespace Pelvera.DocKIT.AllList.Updating
 {
     /// <summary>
     /// The other half of UpdateRunner (missing from the first commit): its state, the batch row loop, the
-    /// metadata update and the run's result and activity log. Carried over from TaskRunnerCore (the first
+    /// metadata update, attachments from disk, the update rule and the run's result and activity log. Carried over from TaskRunnerCore (the first
     /// commit's runner of another version) and adapted to UpdateRunner's names; each method names the
     /// TaskRunnerCore file it comes from.
     /// </summary>
@@ -47,6 +48,7 @@ namespace Pelvera.DocKIT.AllList.Updating
         private string _strParameterColumnName = string.Empty;
         private string _tidyUpListedAttachments = string.Empty;
         private string _pendingMetadataValue = string.Empty;
+        private string _importConditionQuery = string.Empty;
         private bool _fromMigrationPlanner;
         private MigrationHelper _migrationHelper;
         private SiteUpdater _siteUpdater;
@@ -196,6 +198,7 @@ namespace Pelvera.DocKIT.AllList.Updating
             _selectedAction = _currentModule == MigrationSettings.Constants.ModuleEnum.Folder ? _taskSettings.Metadata.FolderAction : _taskSettings.Metadata.ItemAction;
             _selAction = _selectedAction.ToString();
             _strParameterColumnName = Consts.CSV_ID;
+            PrepareUpdateQueryString();
         }
 
         /// <summary>
@@ -209,6 +212,9 @@ namespace Pelvera.DocKIT.AllList.Updating
             try
             {
                 _destinationList = RemoteList.Open(_taskSettings.DestinationSite.URL, _taskSettings.DestinationSite.TargetLibraryUrl, credential);
+                // TaskRunnerCore.6 GetDestinationList: the task's fill-in setting decides whether new choice
+                // values and terms are added.
+                _destinationList.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
                 _taskSettings.Lookup.ReadData(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out _rowCount);
                 updateResult = UpdateResult.Complete;
 
@@ -234,6 +240,7 @@ namespace Pelvera.DocKIT.AllList.Updating
                     if (_taskSettings.Lookup.Table == null || _taskSettings.Lookup.Table.Rows.Count == 0)
                         continue;
                     _currentRow = _taskSettings.Lookup.Table.Rows[0];
+                    ReadItemLevelValues(_currentRow);
                     prBarValue = (int)((i * 100) / _rowCount);
 
                     RemoteObjectType oType = RemoteObjectType.None;
@@ -255,6 +262,39 @@ namespace Pelvera.DocKIT.AllList.Updating
             }
         }
 
+        /// <summary>
+        /// The row's item-level values (TaskRunnerCore.4 UpdateProcess, "Get item level management values"):
+        /// the optional New_Folder column names the subfolder the row's item goes to (created when missing),
+        /// and with the attachment option the task's attachment column lists the attachments (files or
+        /// folders on disk to add, or names to delete), separated by ';'.
+        /// </summary>
+        private void ReadItemLevelValues(DataRow dataRow)
+        {
+            string newFolderColumn = MigrationSettings.LocalizedResStrings.Current.BatchFileFields.New_Folder;
+            _lookupPropertyName = string.Empty;
+            if (dataRow.Table.Columns.IndexOf(newFolderColumn) != -1)
+            {
+                _lookupPropertyName = System.DBNull.Value.Equals(dataRow[newFolderColumn]) ? "" : dataRow[newFolderColumn].ToString().Trim();
+            }
+            string attachmentColumn = _taskSettings.Metadata.AttachmentColumn;
+            if (_taskSettings.Metadata.AttachmentOption && !string.IsNullOrEmpty(attachmentColumn) && dataRow.Table.Columns.IndexOf(attachmentColumn) != -1)
+            {
+                _tidyUpListedAttachments = System.DBNull.Value.Equals(dataRow[attachmentColumn]) ? "" : dataRow[attachmentColumn].ToString();
+            }
+        }
+
+        /// <summary>
+        /// Columns of the batch file that hold no field value (ListDetailsCache.AssociateDestinationListColumns:
+        /// the action and attachment columns go to the runner, not to the item), nor the New_Folder column.
+        /// </summary>
+        private bool IsRunnerColumn(string columnName)
+        {
+            return string.Equals(columnName, _strParameterColumnName, StringComparison.OrdinalIgnoreCase)
+                || string.Equals(columnName, MigrationSettings.LocalizedResStrings.Current.BatchFileFields.New_Folder, StringComparison.OrdinalIgnoreCase)
+                || string.Equals(columnName, _taskSettings.Metadata.ActionColumn, StringComparison.InvariantCultureIgnoreCase)
+                || string.Equals(columnName, _taskSettings.Metadata.AttachmentColumn, StringComparison.InvariantCultureIgnoreCase);
+        }
+
         /// <summary>The current row's value of the named column; empty when the row lacks it.</summary>
         private string EvaluateParameterColumnValue(string columnName, string subCategoryInstruction)
         {
@@ -269,21 +309,74 @@ namespace Pelvera.DocKIT.AllList.Updating
         /// </summary>
         private bool IsValidUpdation(RemoteItem lookupFile, string folderPath)
         {
-            if (string.IsNullOrEmpty(folderPath))
+            if (!string.IsNullOrEmpty(folderPath) && !lookupFile.GetServerRelativeUrl().StartsWith(folderPath.TrimEnd('/') + "/", StringComparison.OrdinalIgnoreCase))
+                return false;
+            return DoesRuleAllowUpdate(lookupFile);
+        }
+
+        /// <summary>
+        /// The task's update rules joined into one condition, one rule per line (TaskRunnerCore
+        /// PrepareUpdateQueryString); empty when the task applies no condition.
+        /// </summary>
+        private void PrepareUpdateQueryString()
+        {
+            StringBuilder queryString = new StringBuilder();
+            if (_taskSettings.UpdateRuleSettings.ApplyImportCondition)
+            {
+                foreach (UpdateRules rule in _taskSettings.metadataRules)
+                {
+                    if (!string.IsNullOrEmpty(rule.InternalRule))
+                        queryString.Append(rule.InternalRule + System.Environment.NewLine);
+                }
+            }
+            _importConditionQuery = queryString.ToString().Trim();
+        }
+
+        /// <summary>
+        /// Whether the task's rule lets the existing item be updated (TaskRunnerCore.10 and TaskRunnerCore.2
+        /// ValidateMetadataRule): the condition is run against a one-row table of the item's values; a
+        /// satisfied rule allows the update when the task acts on satisfied rules, an unsatisfied one when
+        /// it acts on the others. A rule that cannot be evaluated allows nothing. Items not yet in the list
+        /// and tasks without a condition are always allowed.
+        /// </summary>
+        private bool DoesRuleAllowUpdate(RemoteItem lookupFile)
+        {
+            if (string.IsNullOrEmpty(_importConditionQuery) || !lookupFile.ExistsInDestination())
                 return true;
-            return lookupFile.GetServerRelativeUrl().StartsWith(folderPath.TrimEnd('/') + "/", StringComparison.OrdinalIgnoreCase);
+            try
+            {
+                DataTable metadataRuleTable = new DataTable();
+                foreach (KeyValuePair<string, object> value in lookupFile.GetFieldValues())
+                {
+                    if (!metadataRuleTable.Columns.Contains(value.Key))
+                        metadataRuleTable.Columns.Add(value.Key, typeof(string));
+                }
+                DataRow metadataRuleRow = metadataRuleTable.NewRow();
+                foreach (KeyValuePair<string, object> value in lookupFile.GetFieldValues())
+                {
+                    metadataRuleRow[value.Key] = value.Value == null ? (object)DBNull.Value : Convert.ToString(value.Value, CultureInfo.InvariantCulture);
+                }
+                metadataRuleTable.Rows.Add(metadataRuleRow);
+                bool satisfied = metadataRuleTable.Select(_importConditionQuery).Length == 1;
+                return satisfied == _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied;
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(MigrationSettings.Constants.FileNames.FromClientIDBatchUpdatingErrorLog, MigrationSettings.LocalizedResStrings.Current.ProcessingResStrings.UpdatingFile, new object[] { ex.Message, _importConditionQuery });
+                return false;
+            }
         }
 
         /// <summary>
         /// Writes the current row's values to the item (TaskRunnerCore.5 UpdateItemMetadata): every column
-        /// of the batch file except the one that names the item is taken as a field of the list. A saved
+        /// of the batch file except those the runner reads (IsRunnerColumn) is taken as a field of the list. A saved
         /// item counts towards the product's usage (TaskRunnerCore.10).
         /// </summary>
         private bool UpdateMetadata(RemoteItem lookupFile, ref string exceptionMessage)
         {
             foreach (DataColumn column in _currentRow.Table.Columns)
             {
-                if (string.Equals(column.ColumnName, _strParameterColumnName, StringComparison.OrdinalIgnoreCase))
+                if (IsRunnerColumn(column.ColumnName))
                     continue;
                 lookupFile.Metadata[column.ColumnName] = _currentRow.IsNull(column) ? string.Empty : _currentRow[column].ToString();
             }
@@ -295,9 +388,121 @@ namespace Pelvera.DocKIT.AllList.Updating
             return ret;
         }
 
-        /// <summary>Adds the row's attachments to the item; the batch file of this version names none.</summary>
+        /// <summary>
+        /// Attaches every file or folder in the row's semicolon-separated attachment value (TaskRunnerCore.10
+        /// UploadAttachment). Empty segments are skipped; a path that is no existing folder is taken as a
+        /// file. Failures are gathered into the row's remarks.
+        /// </summary>
         private void UpdateAttachments(RemoteItem lookupFile)
         {
+            StringBuilder mainErrorString = new StringBuilder();
+            string subErrorString = string.Empty;
+            string returnErrorMessage = string.Empty;
+            try
+            {
+                if (!string.IsNullOrEmpty(_tidyUpListedAttachments))
+                {
+                    foreach (string fileOrFolderPath in _tidyUpListedAttachments.Split(new[] { ';' }))
+                    {
+                        if (!string.IsNullOrEmpty(fileOrFolderPath))
+                        {
+                            DirectoryInfo directoryInfo = new DirectoryInfo(fileOrFolderPath.Trim());
+                            if (directoryInfo.Exists)
+                            {
+                                AddAttachmentFolder(lookupFile, directoryInfo.FullName, out subErrorString);
+                                if (!string.IsNullOrEmpty(subErrorString))
+                                    mainErrorString.AppendLine(subErrorString);
+                            }
+                            else
+                            {
+                                returnErrorMessage = AddAttachment(lookupFile, new FileInfo(fileOrFolderPath.Trim()));
+                                if (!string.IsNullOrEmpty(returnErrorMessage))
+                                    mainErrorString.AppendLine(returnErrorMessage);
+                            }
+                        }
+                    }
+                    if (mainErrorString.Length > 0)
+                    {
+                        lookupErrorMessage = AppendMessage(lookupErrorMessage, mainErrorString.ToString());
+                        ErrorLog.ActiveErrorLogWriter.WriteToLog(MigrationSettings.Constants.FileNames.FromClientIDBatchUpdatingErrorLog, MigrationSettings.LocalizedResStrings.Current.ProcessingResStrings.UpdatingFile, lookupErrorMessage);
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                lookupErrorMessage = AppendMessage(lookupErrorMessage, ex.Message);
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(MigrationSettings.Constants.FileNames.FromClientIDBatchUpdatingErrorLog, MigrationSettings.LocalizedResStrings.Current.ProcessingResStrings.UpdatingFile, ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Attaches the files directly inside folderPath (TaskRunnerCore.10 AddAttachmentFolder). errorMessage
+        /// is empty on full success, else one line per failed file; an empty folder is reported too.
+        /// </summary>
+        private void AddAttachmentFolder(RemoteItem lookupFile, string folderPath, out string errorMessage)
+        {
+            StringBuilder errorString = new StringBuilder();
+            try
+            {
+                string[] filePaths = Directory.GetFiles(folderPath);
+                errorMessage = string.Empty;
+                if (filePaths.Length != 0)
+                {
+                    foreach (string fPath in filePaths)
+                    {
+                        string message = AddAttachment(lookupFile, new FileInfo(fPath));
+                        if (!string.IsNullOrEmpty(message))
+                            errorString.AppendLine(message);
+                    }
+                    errorMessage = errorString.ToString();
+                }
+                else
+                {
+                    errorMessage = folderPath;
+                }
+            }
+            catch (Exception ex)
+            {
+                errorMessage = ex.Message;
+            }
+        }
+
+        /// <summary>
+        /// Adds one file from disk as an attachment (TaskRunnerCore.10 AddAttachment): empty on success, when
+        /// the file also counts towards the product's usage, else a message naming the file.
+        /// </summary>
+        private string AddAttachment(RemoteItem lookupFile, FileInfo fileInfo)
+        {
+            string returnMessage = string.Empty;
+            try
+            {
+                if (fileInfo != null && fileInfo.Exists)
+                {
+                    double size;
+                    using (FileStream fs = System.IO.File.Open(fileInfo.FullName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                    {
+                        size = fs.Length;
+                        returnMessage = lookupFile.GetAttachmentCollection().Add(fileInfo.Name, fs);
+                    }
+                    if (string.IsNullOrEmpty(returnMessage))
+                    {
+                        ProductStatisticsManager.IncrementFileCount(_taskName, _taskType, size, 1, _taskSettings.CreatedOn);
+                    }
+                    else
+                    {
+                        returnMessage = string.Concat(returnMessage, " ", fileInfo.Name);
+                    }
+                }
+                else
+                {
+                    returnMessage = fileInfo == null ? string.Empty : fileInfo.FullName;
+                }
+            }
+            catch (Exception ex)
+            {
+                returnMessage = ex.Message;
+            }
+            return returnMessage;
         }
 
         /// <summary>Adds the row's attachments to the folder's item; the batch file of this version names none.</summary>

@@ -1,0 +1,52 @@
+using System.IO;
+using System.Linq;
+using Microsoft.SharePoint.Client;
+using Pelvera.DocKIT.AllList;
+using Pelvera.DocKIT.AllList.Updating;
+using Pelvera.DocKIT.AllList.Updating.Model;
+using Xunit;
+
+namespace ListUpdater.Tests
+{
+    /// <summary>Job 2: the task's item action creates and deletes items and folders, one batch row each.</summary>
+    public class ItemFolderActionTests
+    {
+        internal static ListItem[] Items()
+        {
+            using (var context = new ClientContext(UpdateRunnerJobTests.SiteUrl))
+            {
+                CamlQuery query = CamlQuery.CreateAllItemsQuery();
+                query.ViewXml = "<View Scope=\"RecursiveAll\"></View>";
+                ListItemCollection items = context.Web.Lists.GetByTitle("Contacts").GetItems(query);
+                context.Load(items);
+                context.ExecuteQuery();
+                return items.ToArray();
+            }
+        }
+
+        [Fact]
+        public void ItemActionsCreateAndDeleteItemsAndFolders()
+        {
+            using (var root = new DataRoot())
+            {
+                // Rows naming no item create one, in the New_Folder folder when the row names one (the folder
+                // is created first).
+                UpdateRunnerJobTests.PrepareTask(root, "CSV_ID,Title,Status,New_Folder\r\n0,Gamma,New,\r\n0,Delta,New,Archive\r\n",
+                    t => t.Metadata.ItemAction = ItemActionOptions.CreateNew);
+                Assert.Equal(RunTaskResult.Success, UpdateRunnerJobTests.Run(root));
+                Assert.Equal("New", UpdateRunnerJobTests.StatusOf(3));
+                ListItem delta = Items().Single(i => (string)i["Title"] == "Delta");
+                Assert.Equal("/sites/updater/Lists/Contacts/Archive/" + delta.Id + "_.000", (string)delta["FileRef"]);
+
+                // The delete action removes the item and the folder that the rows name.
+                TaskSettings task = TaskSettings.CreateInstance("UpdateContacts", ListManagement.AllListUpdatingBatchMode);
+                System.IO.File.WriteAllText(task.BatchOptions.BatchFileName, "CSV_ID,Status\r\n1,\r\nArchive,\r\n");
+                task.Metadata.ItemAction = ItemActionOptions.Delete;
+                Assert.True(task.Save(true));
+                Assert.Equal(RunTaskResult.Success, UpdateRunnerJobTests.Run(root));
+
+                Assert.Equal(new[] { "Beta", "Gamma" }, Items().Select(i => (string)i["Title"]).OrderBy(t => t).ToArray());
+            }
+        }
+    }
+}

@@ -1,0 +1,30 @@
+using Pelvera.DocKIT.AllList;
+using Pelvera.DocKIT.AllList.Updating;
+using Pelvera.DocKIT.AllList.Updating.Model;
+using Xunit;
+
+namespace ListUpdater.Tests
+{
+    /// <summary>Job 3: a quick update changes only those of the selected items that satisfy the task's rule.</summary>
+    public class RuleUpdateJobTests
+    {
+        [Fact]
+        public void OnlyItemsSatisfyingTheRuleAreUpdated()
+        {
+            using (var root = new DataRoot())
+            {
+                UpdateRunnerJobTests.PrepareTask(root, "CSV_ID,Status\r\n1,Archived\r\n2,Archived\r\n", t =>
+                {
+                    t.UpdateRuleSettings.ApplyImportCondition = true;
+                    t.UpdateRuleSettings.ImportIfRuleSatisfied = true;
+                    t.metadataRules.Add(new UpdateRules("Title is Alpha", "[Title] = 'Alpha'"));
+                });
+
+                Assert.Equal(RunTaskResult.Success, UpdateRunnerJobTests.Run(root));
+
+                Assert.Equal("Archived", UpdateRunnerJobTests.StatusOf(1));
+                Assert.Equal("Open", UpdateRunnerJobTests.StatusOf(2));
+            }
+        }
+    }
+}
