@@ -13,6 +13,8 @@ Public Module Program
         writer.ErrorLogPath = AppPaths.GetAllUsersApplicationDataFolderPath()
         System.Windows.Forms.Application.EnableVisualStyles()
         If args.Length > 0 AndAlso String.Equals(args(0), "tasks", StringComparison.OrdinalIgnoreCase) Then
+            ' The task manager registers itself under its name on the running application.
+            Startup.Application.CurrentApplication = New Startup.Application()
             System.Windows.Forms.Application.Run(New TaskTree.MainForm())
         Else
             System.Windows.Forms.Application.Run(New Forms.MainForm())

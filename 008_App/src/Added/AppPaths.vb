@@ -64,8 +64,9 @@ Public Class AppPaths
         Return Folder()
     End Function
 
+    ''' <summary>The list exporter's saved tasks: the folder where each task's settings are kept.</summary>
     Public Shared Function TaskFolder() As String
-        Return Folder("Tasks")
+        Return Pelvera.SPListX.TaskBase.TasksRoot & Path.DirectorySeparatorChar
     End Function
 
     Public Shared Function GetTaskFolderPath() As String

@@ -165,7 +165,7 @@ Namespace Forms
                 Return Pelvera.Windows.Application.Usage.Product.EvalType
             End Get
         End Property
-        Public Shared ReadOnly Property EvaluationType As EvalTypeEnum = EvalTypeEnum.Unregistered
+        Public Shared ReadOnly Property EvaluationType As Pelvera.Windows.Application.Usage.EvalTypeEnum = Pelvera.Windows.Application.Usage.EvalTypeEnum.Unregistered
         Public Shared ReadOnly Property IsTrial As Boolean = True
         Public Shared ReadOnly Property LicenseExpired As Boolean = True
         Public Shared ReadOnly Property LicenseKey As String = Nothing
@@ -200,7 +200,7 @@ Namespace Forms
             Return ""
         End Function
         Public Shared Function GetDeletedDataSize() As String
-            Return ""
+            Return "0"
         End Function
         Public Shared Function InstalledDate() As String
             Return ""

@@ -3,29 +3,6 @@
 ' windows always take their evaluation/registration path.
 Imports System.IO
 
-''' <summary>
-''' Licence types that the windows compare with. Bridge until 017's
-''' Pelvera.Windows.Application.Usage.EvalTypeEnum holds all of them: the shared members keep 017's
-''' values, the others get values that 017's Product never sets.
-''' </summary>
-Public Enum EvalTypeEnum
-    Expired = 0
-    Eval = 1
-    Full = 2
-    NFRLicense = 3
-    MultiServer = 4
-    Consulting = 5
-    Invalid = 100
-    Evaluation = 101
-    DaysTrial = 102
-    General = 103
-    GracePeriod = 104
-    Unregistered = 105
-    CorporateEval = 106
-    NoEval = 107
-    None = 108
-End Enum
-
 ''' <summary>Product and licence information of the program (no licence: evaluation).</summary>
 Public NotInheritable Class AppInfo
     Private Sub New()
@@ -58,8 +35,8 @@ Public NotInheritable Class AppInfo
     ''' <summary>The licensed product name; empty, since no licence is installed.</summary>
     Public Shared ReadOnly Property Product As String = ""
     Public Shared ReadOnly Property IsEvaluation As Boolean = True
-    Public Shared ReadOnly Property LicenseType As EvalTypeEnum = EvalTypeEnum.Invalid
-    Public Shared ReadOnly Property EvaluationType As EvalTypeEnum = EvalTypeEnum.Unregistered
+    Public Shared ReadOnly Property LicenseType As Pelvera.Windows.Application.Usage.EvalTypeEnum = Pelvera.Windows.Application.Usage.EvalTypeEnum.Invalid
+    Public Shared ReadOnly Property EvaluationType As Pelvera.Windows.Application.Usage.EvalTypeEnum = Pelvera.Windows.Application.Usage.EvalTypeEnum.Unregistered
     Public Shared ReadOnly Property EvalType As Pelvera.Windows.Application.Usage.EvalTypeEnum
         Get
             Return Pelvera.Windows.Application.Usage.Product.EvalType

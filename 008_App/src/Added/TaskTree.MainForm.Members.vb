@@ -26,10 +26,13 @@ Namespace TaskTree
                     Return ApplicationName
                 End Get
             End Property
-            Public ReadOnly Property TaskType As String
+            Public Property TaskType As String
                 Get
                     Return IsApplicationLibrary
                 End Get
+                Set(ByVal value As String)
+                    IsApplicationLibrary = value
+                End Set
             End Property
             Public Property TaskOwner As String
                 Get

@@ -89,7 +89,7 @@ Partial Public Class MainForm
                 ' later calls skip the load.
                 If String.IsNullOrEmpty(pair.TaskType) OrElse String.Equals(pair.TaskType, StringTable.UnknownTaskType, StringComparison.InvariantCultureIgnoreCase) Then
                     settings = TaskSettings.Load(pair.TaskName, StringTable.UnknownTaskType)
-                    pair.TaskType = settings.GetTaskTypeName()
+                    pair.TaskType = settings.GetExportMode()
                     row.Tag = pair
                 End If
                 _taskType = pair.TaskType
@@ -612,7 +612,7 @@ Partial Public Class MainForm
         ' Equivalent to "file exists AndAlso not scheduled". For example, an existing file that is
         ' already scheduled leaves the item disabled. OrElse skips the IsScheduled call when the
         ' file is missing.
-        Me.scheduleMenuItem.Enabled = Not (Not FileExistsInDirectory(TaskGridActivityLogPath) OrElse Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsScheduled(TaskGridActivityLogPath, True))
+        Me.scheduleMenuItem.Enabled = Not (Not FileExistsInDirectory(TaskGridActivityLogPath) OrElse Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsTaskExists(TaskGridActivityLogPath, True))
 
         Me.UpdateCommandState()
 

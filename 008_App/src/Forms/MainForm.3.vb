@@ -253,7 +253,7 @@ Namespace Forms
                                         ' A folder is shown only if the category lists it and a
                                         ' valid task XML exists for it. Other folders are skipped
                                         ' silently.
-                                        If (listitem.Contains(directoryName) AndAlso File.Exists(TaskBase.GetValidXmlPath(directoryName))) Then
+                                        If (listitem.Contains(directoryName) AndAlso File.Exists(TaskBase.BuildSettingsPath(directoryName))) Then
 
                                             text = ResourceText.ImageActive
 
@@ -331,7 +331,7 @@ Namespace Forms
                                         text = String.Empty
                                         ' This is the inverse of the category test: the folder is
                                         ' not listed anywhere but has a valid task XML.
-                                        If (Not documentList.Contains(directoryName) AndAlso File.Exists(TaskBase.GetValidXmlPath(directoryName))) Then
+                                        If (Not documentList.Contains(directoryName) AndAlso File.Exists(TaskBase.BuildSettingsPath(directoryName))) Then
                                             If knownRows.Count = 0 AndAlso Not IsTargetProcessRunning() Then
                                                 ' For unclaimed folders the loader is run per
                                                 ' folder, under the same no-runs,
@@ -499,7 +499,7 @@ Namespace Forms
                             directoryName = directoryPath.Substring(directoryPath.LastIndexOf(ResourceText.PathSeparator) + 1)
                             text = String.Empty
                             Cursor.Current = Cursors.WaitCursor
-                            If (sourceListItemCollection.Contains(directoryName) AndAlso File.Exists(TaskBase.GetValidXmlPath(directoryName))) Then
+                            If (sourceListItemCollection.Contains(directoryName) AndAlso File.Exists(TaskBase.BuildSettingsPath(directoryName))) Then
                                 text = ResourceText.ImageActive
                                 currentItemCount = currentItemCount + 1
                                 ActiveWatcher.WriteStatus(ResourceText.ReloadProgress, CInt((currentItemCount / directoryCount) * 100))

@@ -93,9 +93,9 @@ Namespace Forms
                         ' without schedule properties.
                         onjPrgInstall = CreateObject(StringTable.SchedulerProgId())
                         CallByName(onjPrgInstall, StringTable.SchedulerModeProperty(), CallType.Let, StringTable.SchedulerModeValue())
-                        ' "And" does not short-circuit, so LoadSettings runs even when the
+                        ' "And" does not short-circuit, so IsTaskExists runs even when the
                         ' scheduler object is Nothing.
-                        If Not onjPrgInstall Is Nothing And ScheduleTaskSettings.LoadSettings(sProfileName, True) Then
+                        If Not onjPrgInstall Is Nothing And ScheduleTaskSettings.IsTaskExists(sProfileName, True) Then
                             oScheduleSettings = CallByName(onjPrgInstall, StringTable.GetSettingsMethod(), CallType.Get, sProfileName)
                             If Not oScheduleSettings Is Nothing Then
                                 Dim oIntervalArgument As Object = Nothing
@@ -131,7 +131,7 @@ Namespace Forms
                     ' For example, FilePath "C:\Exports" and pattern "Weekly" give "C:\Exports",
                     ' then the separator, then "Weekly", then the extension.
                     newFilePath = oTaskSettings.FilePath & StringTable.PathSeparator() & oTaskSettings.FilePattern & StringTable.FileExtension()
-                    oTaskInfo = New TaskInfo(oTaskSettings.ProfileName, sDesc, sLis, oTaskSettings.TaskType, oTaskSettings.Destination, newFilePath, oTaskSettings.RunStartTime, sCategory)
+                    oTaskInfo = New TaskInfo(oTaskSettings.TaskName, sDesc, sLis, oTaskSettings.ExportMode, oTaskSettings.Destination, newFilePath, oTaskSettings.RunStartTime, sCategory)
                     Return oTaskInfo
                 End If
 

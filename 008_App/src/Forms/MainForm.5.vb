@@ -93,7 +93,7 @@ Partial Public Class MainForm
             If Directory.Exists(AppEnvironment.StartupPath()) = True Then
                 If TaskName IsNot Nothing Then
                     For Each TaskNameMatch As String In TaskName
-                        If File.Exists(Pelvera.SPListX.TaskBase.GetScheduleTaskSettingsPath(TaskNameMatch)) = True Then
+                        If File.Exists(Pelvera.SPListX.TaskBase.BuildSettingsPath(TaskNameMatch)) = True Then
                             SPXScheduleTaskName = StringTable.ScheduleTaskName()
                             AddScheduleTaskSpecificMessage(TaskNameMatch)
                         End If
@@ -106,7 +106,7 @@ Partial Public Class MainForm
                         ' If the separator is absent, LastIndexOf gives -1 and the whole string is
                         ' kept.
                         Dim ScheduleTaskSubFolder As String = ScheduleTaskDirInfo.Substring(ScheduleTaskDirInfo.LastIndexOf(StringTable.PathSeparator()) + 1)
-                        If File.Exists(Pelvera.SPListX.TaskBase.GetScheduleTaskSettingsPath(ScheduleTaskSubFolder)) = True Then
+                        If File.Exists(Pelvera.SPListX.TaskBase.BuildSettingsPath(ScheduleTaskSubFolder)) = True Then
                             SPXScheduleTaskName = StringTable.ScheduleTaskName()
                             AddScheduleTaskSpecificMessage(ScheduleTaskSubFolder)
                         End If
@@ -219,12 +219,12 @@ Partial Public Class MainForm
     Private Function IsScheduledTask(ByVal TaskName As String) As Boolean
         If TaskName <> String.Empty Then
 
-            ' A task that can run answers from its tag value, converted to Boolean under Option
-            ' Strict Off. Otherwise the answer comes from the tracked name list.
-            If ScheduleTaskSettings.CanRunScheduleTask(TaskName, True) = True Then
+            ' A scheduled task of the product answers from the scheduler's running state.
+            ' Otherwise the answer comes from the tracked name list.
+            If ScheduleTaskSettings.IsTaskExists(TaskName, True) = True Then
 
-                ErrorLogHost.GetInstance().WriteToLog(StringTable.ScheduleLogSource(), StringTable.IsTaskRunningCaption(), StringTable.TaskStatusPrefix() & CStr(ScheduleTaskSettings.GetScheduleTaskTagValue(TaskName)))
-                Return ScheduleTaskSettings.GetScheduleTaskTagValue(TaskName)
+                ErrorLogHost.GetInstance().WriteToLog(StringTable.ScheduleLogSource(), StringTable.IsTaskRunningCaption(), StringTable.TaskStatusPrefix() & CStr(ScheduleTaskSettings.IsTaskRunning(TaskName)))
+                Return ScheduleTaskSettings.IsTaskRunning(TaskName)
             End If
 
 

@@ -340,7 +340,7 @@ Partial Public Class MainForm
                 OnProcessStatusUpdate(ResourceStrings.LoadTasksStatus() & NameFormatter.GetText(selectedTask) & ResourceStrings.ProgressSuffix())
                 ProcessStatusUpdater.CreateDialog(False)
                 If loadSettings Then
-                    Dim settings As TaskSettings = TaskSettings.GetTaskWithCustomSettings(selectedTask, taskFolder)
+                    Dim settings As TaskSettings = TaskSettings.Load(selectedTask, selectedTask, taskFolder)
                     If Not settings Is Nothing Then
                         ' When no settings are found, RunAsAccount keeps whatever value it had
                         ' before.

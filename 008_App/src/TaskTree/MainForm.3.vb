@@ -43,7 +43,7 @@ Partial Public Class MainForm
           scheduler = CreateObject(ResourceStrings.SchedulerProgId(), "")
           CallByName(scheduler, ResourceStrings.SchedulerConnectProperty(), CallType.Let, ResourceStrings.SchedulerConnectValue())
 
-          If scheduler IsNot Nothing And ScheduleTaskSettings.IsScheduled(taskName, True) Then
+          If scheduler IsNot Nothing And ScheduleTaskSettings.IsTaskExists(taskName, True) Then
             scheduledTask = CallByName(scheduler, ResourceStrings.SchedulerGetTaskMethod(), CallType.Get, taskName)
             If scheduledTask IsNot Nothing Then
               Dim farmIdArgument As Object = Nothing
@@ -76,10 +76,10 @@ Partial Public Class MainForm
           scheduledTask = Nothing
           scheduler = Nothing
         End Try
-        runTime = tdCategory.TaskId()
+        runTime = tdCategory.GetTaskName()
         runTime = String.Concat(tdCategory.NextRunDate(), ResourceStrings.RunTimeSeparator(), tdCategory.NextRunTime(), ResourceStrings.RunTimeSuffix())
 
-        ret = New TaskInfo(tdCategory.AliasName(), description,
+        ret = New TaskInfo(tdCategory.GetTaskName(), description,
                            schedule,
                            tdCategory.Frequency(), tdCategory.StatusText(),
                            runTime, tdCategory.LastRun(), taskCategory

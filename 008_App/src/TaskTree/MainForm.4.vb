@@ -75,7 +75,7 @@ Namespace TaskTree
                         ' When a list is given, only those names are loaded, and a name is skipped
                         ' if its settings file is missing.
                         For Each taskName As String In categoryTaskLists
-                            If File.Exists(TaskBase.GetTaskSettingsFilePath(taskName)) Then
+                            If File.Exists(TaskBase.BuildSettingsPath(taskName)) Then
                                 LoadTaskBase(taskName)
                             End If
                         Next
@@ -85,7 +85,7 @@ Namespace TaskTree
                             ' The task name is the text after the last separator in the folder
                             ' path. Only folders that hold a settings file are loaded.
                             taskListName = taskFolder.Substring(taskFolder.LastIndexOf(ResourceStrings.PathSeparator()) + 1)
-                            If File.Exists(TaskBase.GetTaskSettingsFilePath(taskListName)) Then
+                            If File.Exists(TaskBase.BuildSettingsPath(taskListName)) Then
                                 LoadTaskBase(taskListName)
                             End If
                         Next
@@ -196,11 +196,11 @@ Namespace TaskTree
             ' In Visual Basic, Nothing compares equal to String.Empty, so a Nothing name also
             ' returns False.
             If taskName <> String.Empty Then
-                ' When this setting is True, the result comes from the setting itself, and the
+                ' For a scheduled task of the product, the scheduler's running state decides, and the
                 ' tracked process list is ignored.
-                If (ScheduleTaskSettings.UseDialUpConnection(taskName, True)) Then
-                    Logger.GetInstance().WriteToLog(ResourceStrings.TaskStateLogSource(), ResourceStrings.DialUpCheckLogName(), ResourceStrings.DialUpLogPrefix() & CStr(ScheduleTaskSettings.UseDialUpConnection(taskName)))
-                    isTaskActive = ScheduleTaskSettings.UseDialUpConnection(taskName)
+                If (ScheduleTaskSettings.IsTaskExists(taskName, True)) Then
+                    Logger.GetInstance().WriteToLog(ResourceStrings.TaskStateLogSource(), ResourceStrings.DialUpCheckLogName(), ResourceStrings.DialUpLogPrefix() & CStr(ScheduleTaskSettings.IsTaskRunning(taskName)))
+                    isTaskActive = ScheduleTaskSettings.IsTaskRunning(taskName)
 
                 Else
                     isTaskActive = activeProcessNames.Contains(taskName)

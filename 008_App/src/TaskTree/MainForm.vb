@@ -106,8 +106,8 @@ Namespace TaskTree
                     ' settings once. The result is cached in the row's Tag, so later selections
                     ' skip the lookup.
                     If String.IsNullOrEmpty(item.TaskType) OrElse String.Equals(item.TaskType, ResourceStrings.AllTasks, StringComparison.InvariantCultureIgnoreCase) Then
-                        Dim settings As TaskSettings = TaskSettings.GetTaskSetting(item.TaskName, ResourceStrings.AllTasks)
-                        item.TaskType = settings.GetTaskTypeName()
+                        Dim settings As TaskSettings = TaskSettings.Load(item.TaskName, ResourceStrings.AllTasks)
+                        item.TaskType = settings.GetExportMode()
                         itm.Tag = item
                     End If
 
@@ -615,9 +615,9 @@ Namespace TaskTree
             CleanupHistoryButton.Enabled = hasItems
             DeleteTaskButton.Enabled = canModify
             RunNowButton.Enabled = canModify
-            ' Recreate is offered only when the task file exists and the task is not flagged as an
-            ' asynchronous process.
-            RecreateScheduleMenuItem.Enabled = TaskFileExists(previousTaskName) AndAlso Not ScheduleTaskSettings.AsynchronousProcess(previousTaskName, True)
+            ' Recreate is offered only when the task file exists and the product's scheduled task
+            ' does not.
+            RecreateScheduleMenuItem.Enabled = TaskFileExists(previousTaskName) AndAlso Not ScheduleTaskSettings.IsTaskExists(previousTaskName, True)
             SetOpenLogMenuItem()
             ' While the task runs, the title shows a read-only suffix matching the disabled Delete
             ' and Run Now commands.

@@ -11,7 +11,7 @@ namespace Pelvera.SPListX.Exporting.Model
     /// </summary>
     [XmlType("TaskSettings", Namespace = "http://schemas.pelvera.com/SPListX/tasksettings/")]
     [System.Serializable()]
-    public class TaskSettings : TaskBase
+    public partial class TaskSettings : TaskBase
     {
         /// <summary>
         /// Represents the category name of the task.

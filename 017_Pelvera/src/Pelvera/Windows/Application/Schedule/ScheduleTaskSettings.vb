@@ -4,7 +4,7 @@ Imports Pelvera.Windows.Application.Logging
 
 Namespace Pelvera.Windows.Application.Schedule
 <Serializable()> <Xml.Serialization.XmlType("ScheduleTaskSettings", Namespace:="http://schemas.pelvera.com/application/schedule/")> _
-Public Class ScheduleTaskSettings : Implements IScheduleTaskSettings, ISchedulePasswordSettings, IScheduleMonthOptions, IScheduleAdvancedOptions
+Partial Public Class ScheduleTaskSettings : Implements IScheduleTaskSettings, ISchedulePasswordSettings, IScheduleMonthOptions, IScheduleAdvancedOptions
 
 #Region " Declarations "
     ''' <summary>
