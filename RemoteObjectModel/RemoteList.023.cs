@@ -469,6 +469,30 @@ namespace Pelvera.DocKIT.AllList.Updating
             }
         }
 
+        /// <summary>
+        /// Copies the content into the item's folder as a file of that name, replacing one of that name, and
+        /// makes the file's list item this item; returns an error message, empty on success.
+        /// </summary>
+        public string UploadFile(string fileName, Stream content)
+        {
+            try
+            {
+                string folderUrl = _item == null ? _newItemFolderUrl : Convert.ToString(_item["FileDirRef"]);
+                Folder folder = _list.Context.Web.GetFolderByServerRelativeUrl(folderUrl);
+                Microsoft.SharePoint.Client.File file = folder.Files.Add(new FileCreationInformation { Url = fileName, ContentStream = content, Overwrite = true });
+                ListItem item = file.ListItemAllFields;
+                _list.Context.Load(item);
+                _list.Context.ExecuteQuery();
+                _item = item;
+                _exists = null;
+                return string.Empty;
+            }
+            catch (Exception ex)
+            {
+                return ex.Message;
+            }
+        }
+
         public bool Delete()
         {
             _item.DeleteObject();

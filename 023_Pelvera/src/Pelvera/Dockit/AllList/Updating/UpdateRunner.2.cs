@@ -197,7 +197,8 @@ namespace Pelvera.DocKIT.AllList.Updating
             }
             _selectedAction = _currentModule == MigrationSettings.Constants.ModuleEnum.Folder ? _taskSettings.Metadata.FolderAction : _taskSettings.Metadata.ItemAction;
             _selAction = _selectedAction.ToString();
-            _strParameterColumnName = Consts.CSV_ID;
+            // A document import names each row's file by its disk path (UpdateRunner.3); other tasks by the item's ID.
+            _strParameterColumnName = IsDocumentImport ? FileOrFolderPath : Consts.CSV_ID;
             PrepareUpdateQueryString();
         }
 
@@ -285,22 +286,29 @@ namespace Pelvera.DocKIT.AllList.Updating
 
         /// <summary>
         /// Columns of the batch file that hold no field value (ListDetailsCache.AssociateDestinationListColumns:
-        /// the action and attachment columns go to the runner, not to the item), nor the New_Folder column.
+        /// the action and attachment columns go to the runner, not to the item), nor the New_Folder column, nor
+        /// the lookup file's row key CSV_ID (LookupDataFile.ReadData requires it; a document import names its
+        /// file by path instead).
         /// </summary>
         private bool IsRunnerColumn(string columnName)
         {
             return string.Equals(columnName, _strParameterColumnName, StringComparison.OrdinalIgnoreCase)
+                || string.Equals(columnName, Consts.CSV_ID, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(columnName, MigrationSettings.LocalizedResStrings.Current.BatchFileFields.New_Folder, StringComparison.OrdinalIgnoreCase)
                 || string.Equals(columnName, _taskSettings.Metadata.ActionColumn, StringComparison.InvariantCultureIgnoreCase)
                 || string.Equals(columnName, _taskSettings.Metadata.AttachmentColumn, StringComparison.InvariantCultureIgnoreCase);
         }
 
-        /// <summary>The current row's value of the named column; empty when the row lacks it.</summary>
+        /// <summary>
+        /// The current row's value of the named column; empty when the row lacks it. For a document import,
+        /// the file name of the row's disk path, by which its file in the library is found.
+        /// </summary>
         private string EvaluateParameterColumnValue(string columnName, string subCategoryInstruction)
         {
             if (_currentRow == null || !_currentRow.Table.Columns.Contains(columnName) || _currentRow.IsNull(columnName))
                 return string.Empty;
-            return _currentRow[columnName].ToString().Trim();
+            string value = _currentRow[columnName].ToString().Trim();
+            return IsDocumentImport ? Path.GetFileName(value) : value;
         }
 
         /// <summary>
@@ -370,10 +378,18 @@ namespace Pelvera.DocKIT.AllList.Updating
         /// <summary>
         /// Writes the current row's values to the item (TaskRunnerCore.5 UpdateItemMetadata): every column
         /// of the batch file except those the runner reads (IsRunnerColumn) is taken as a field of the list. A saved
-        /// item counts towards the product's usage (TaskRunnerCore.10).
+        /// item counts towards the product's usage (TaskRunnerCore.10). For a document import the row's disk
+        /// file is first copied into the library as the item's file (UpdateRunner.3), and counts with its size.
         /// </summary>
         private bool UpdateMetadata(RemoteItem lookupFile, ref string exceptionMessage)
         {
+            double fileSize = 0;
+            if (IsDocumentImport)
+            {
+                exceptionMessage = UploadSourceFile(lookupFile, out fileSize);
+                if (!string.IsNullOrEmpty(exceptionMessage))
+                    return false;
+            }
             foreach (DataColumn column in _currentRow.Table.Columns)
             {
                 if (IsRunnerColumn(column.ColumnName))
@@ -383,7 +399,7 @@ namespace Pelvera.DocKIT.AllList.Updating
             bool ret = lookupFile.SetMetadata(ref exceptionMessage);
             if (ret)
             {
-                ProductStatisticsManager.IncrementFileCount(_taskName, _taskType, 0, 1, _taskSettings.CreatedOn);
+                ProductStatisticsManager.IncrementFileCount(_taskName, _taskType, fileSize, 1, _taskSettings.CreatedOn);
             }
             return ret;
         }

@@ -1,0 +1,72 @@
+using System;
+using System.IO;
+using Microsoft.SharePoint.Client;
+using Microsoft.SharePoint.Client.StandIn;
+using Pelvera.DocKIT.AllList;
+using Pelvera.DocKIT.AllList.Updating;
+using Pelvera.DocKIT.AllList.Updating.Model;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+using Xunit;
+
+namespace ListUpdater.Tests
+{
+    /// <summary>Job 4: an import-documents task copies the files that its lookup file names on disk into a library, each with its row's metadata.</summary>
+    public class ImportDocumentsJobTests
+    {
+        private const string TaskName = "ImportDocs";
+
+        [Fact]
+        public void LookupFileRowsCopyDiskFilesIntoTheLibraryWithTheirMetadata()
+        {
+            using (var root = new DataRoot())
+            {
+                Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Path.Combine(root.Path, "sp"));
+                var web = SiteStore.EnsureWeb(UpdateRunnerJobTests.SiteUrl, "Updater", "TEST\\admin");
+                SiteStore.CreateList(web, "Docs", 101);
+                using (var context = new ClientContext(UpdateRunnerJobTests.SiteUrl))
+                {
+                    context.Web.Lists.GetByTitle("Docs").Fields.AddFieldAsXml("<Field Type=\"Text\" DisplayName=\"Status\" Name=\"Status\" />", true, AddFieldOptions.DefaultValue);
+                    context.ExecuteQuery();
+                }
+                string source = Path.Combine(root.Path, "source");
+                Directory.CreateDirectory(source);
+                System.IO.File.WriteAllText(Path.Combine(source, "plan.txt"), "the plan");
+                System.IO.File.WriteAllText(Path.Combine(source, "notes.txt"), "some notes");
+
+                string lookupFile = Path.Combine(root.Path, "lookup.csv");
+                System.IO.File.WriteAllText(lookupFile, "CSV_ID,FileOrFolderPath,Status\r\n"
+                    + "1," + Path.Combine(source, "plan.txt") + ",Approved\r\n"
+                    + "2," + Path.Combine(source, "notes.txt") + ",Draft\r\n");
+                TaskSettings task = TaskSettings.CreateInstance("", ListManagement.AllListUpdatingBatchMode);
+                task.TaskName = TaskName;
+                task.DestinationSite.URL = UpdateRunnerJobTests.SiteUrl;
+                task.DestinationSite.TargetLibraryUrl = "Docs";
+                task.BatchOptions.BatchFileName = lookupFile;
+                task.Lookup.MetadataFile = lookupFile;
+                task.Metadata.ItemAction = ItemActionOptions.CreateNew;
+                task.Paginate = true;
+                Assert.True(task.Save(true));
+
+                var runner = new UpdateRunner(TaskName, UpdateRunner.ImportDocuments, null, SPAuthenticationMode.Windows);
+                Assert.Equal(RunTaskResult.Success, runner.RunTask(TaskName, false));
+
+                using (var context = new ClientContext(UpdateRunnerJobTests.SiteUrl))
+                {
+                    foreach (var expected in new[] { new[] { "plan.txt", "the plan", "Approved" }, new[] { "notes.txt", "some notes", "Draft" } })
+                    {
+                        Microsoft.SharePoint.Client.File file = context.Web.GetFileByServerRelativeUrl("/sites/updater/Docs/" + expected[0]);
+                        ClientResult<Stream> content = file.OpenBinaryStream();
+                        ListItem item = file.ListItemAllFields;
+                        context.Load(item);
+                        context.ExecuteQuery();
+                        using (var reader = new StreamReader(content.Value))
+                        {
+                            Assert.Equal(expected[1], reader.ReadToEnd());
+                        }
+                        Assert.Equal(expected[2], (string)item["Status"]);
+                    }
+                }
+            }
+        }
+    }
+}
