@@ -118,11 +118,11 @@ Namespace Upgrade
             Dim lblTotal, lblProgress As Integer
             lblProgress = 0
             lblTotal = 0
-            Dim lobjTaskUpgrader As New TaskRunners.UpgradeTaskRunner()
+            Dim lobjTaskUpgrader As New Pelvera.Dockit.UIManagement.TaskUpgrader()
             Try
                 lblProgress = 0
                 lblTotal = mobjOptions._parameters.Count
-                lobjTaskUpgrader.SetDataTable(mdtResult)
+                lobjTaskUpgrader.ReportTable = mdtResult
                 ' A task is upgraded only if the target folder exists and the output folder holds
                 ' no folder named after its template.
                 For Each taskname As KeyValuePair(Of String, String) In mobjOptions._parameters
@@ -145,7 +145,7 @@ Namespace Upgrade
                 Next
                 ' The naming rules are upgraded once, after all tasks, and even if the target
                 ' folder check skipped every task.
-                lobjTaskUpgrader.UpgradeTaskNamingRule(System.IO.Path.Combine(mobjOptions._targetPath, "DtkNamingRule.xml"))
+                lobjTaskUpgrader.UpgradeTaskNamingRule(mobjOptions._targetPath)
             Catch ex As Exception
                 ' One failing task ends the loop and skips the naming rule upgrade; the log
                 ' carries the task in progress at that point.
@@ -153,7 +153,7 @@ Namespace Upgrade
             Finally
                 ' The table is stored even after a failure, so the report shows the rows gathered
                 ' so far.
-                mobjOptions._resultTable = lobjTaskUpgrader.GetDataTable()
+                mobjOptions._resultTable = lobjTaskUpgrader.ReportTable
             End Try
         End Sub
 

@@ -87,7 +87,9 @@ namespace Pelvera.DocKIT.Controls
         Scheduled,
         None,
         MetadataFileColumn,
-        FromCustomProperty
+        FromCustomProperty,
+        DoNotUpdate,
+        DoNothing
     }
     /// <summary>
     /// Options for choosing a content type for each item.

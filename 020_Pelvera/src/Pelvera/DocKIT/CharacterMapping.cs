@@ -27,6 +27,15 @@ namespace Pelvera.DocKIT
             LoadProfiles();
         }
 
+        /// <summary>
+        /// As the callers create it. This product keeps one profile store, so the online-template flag picks
+        /// no other file.
+        /// </summary>
+        public CharacterMapping(bool isO365Template)
+            : this()
+        {
+        }
+
         ~CharacterMapping()
         {
             m_ProfilesTable.Dispose();
@@ -153,6 +162,11 @@ namespace Pelvera.DocKIT
         /// <summary>
         /// Saves the Profile into the xml file.
         /// </summary>
+        public void Save(bool isO365Template)
+        {
+            Save();
+        }
+
         public void Save()
         {
             // Commits pending adds and deletes, so the file holds only current rows and earlier

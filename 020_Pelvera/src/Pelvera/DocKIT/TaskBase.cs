@@ -210,6 +210,15 @@ namespace Pelvera.DocKIT
             }
             set { _taskSettingsPath = value; }
         }
+        /// <summary>
+        /// Bases the settings on the named task in the current tasks folder: settings read from an older
+        /// location (through TaskSettingsPath) are then saved, and dated, as that task.
+        /// </summary>
+        public void SetBaseDate(string taskName)
+        {
+            this.m_TaskName = taskName;
+            _taskSettingsPath = null;
+        }
         public string TaskSettingsFolderPath
         {
             get

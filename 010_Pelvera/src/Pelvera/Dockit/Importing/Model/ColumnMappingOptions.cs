@@ -3,6 +3,7 @@ namespace Pelvera.Dockit.Importing.Model
 	public enum ColumnMappingOptions
 	{
 		UseDefault,
-		UseMappingTemplate
+		UseMappingTemplate,
+		ImportWithoutMapping
 	}
 }

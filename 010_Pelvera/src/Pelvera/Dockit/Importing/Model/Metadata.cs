@@ -15,7 +15,7 @@ namespace Pelvera.Dockit.Importing.Model
     /// through checkAndCreateRow. Default values are generally kept as DBNull, so the row records
     /// only choices that differ from the default.
     /// </summary>
-    public class Metadata : SingleRowTable
+    public partial class Metadata : SingleRowTable
     {
         private MetadataColumns _columns;
         private FileProperties _fileProperties;
@@ -87,6 +87,7 @@ namespace Pelvera.Dockit.Importing.Model
             m_DataTable.Columns.Add(new DataColumn(ColumnNames.MetadataOverrideFileSystemProperties, typeof(bool), "", MappingType.Attribute));
             m_DataTable.Columns.Add(new DataColumn(ColumnNames.MetadataDoNotImportAndPropagate, typeof(bool), "", MappingType.Attribute));
             m_DataTable.Columns.Add(new DataColumn(ColumnNames.MetadataFillInFieldAppendType, typeof(FillInFieldAppendType), "", MappingType.Attribute));
+            AddMappingColumns();
             // The ID is set as the primary key after all columns are added. Rows are then
             // identified by the auto-increment value.
             m_DataTable.PrimaryKey = new DataColumn[] { idColumn };

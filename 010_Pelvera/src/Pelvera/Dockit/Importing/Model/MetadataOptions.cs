@@ -5,6 +5,7 @@ namespace Pelvera.Dockit.Importing.Model
 		DoNotImport,
 		ImportAll,
 		ImportSelected,
-		IgnoreSelected
+		IgnoreSelected,
+		DoNotSetMetadataValues
 	}
 }

@@ -9,7 +9,7 @@ namespace Pelvera.Dockit.Importing.Model
     /// runner use beyond them: the task's description, category and last validation run (kept with the task),
     /// its incremental import settings, and the wizard's run and re-import choices for the current session.
     /// </summary>
-    public class TaskSettings : OldTaskSettings
+    public partial class TaskSettings : OldTaskSettings
     {
         private const string DetailsTableName = "TaskDetails";
         private const string DescriptionColumn = "Description";

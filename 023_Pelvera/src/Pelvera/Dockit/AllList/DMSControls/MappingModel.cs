@@ -10,9 +10,9 @@ namespace Pelvera.DMS.Controls
     public enum MetadataSystemUserUpdateOptions { None, CurrentContributor, Specific, SpecificColumn, Function, CustomProperties }
     // Same values as Pelvera.DocKIT.Controls.ContentTypeOptions, which the task's own metadata settings keep.
     public enum MetadataContentTypeOptions { None = 0, Specific = 1, CustomProperties = 2, SpecificColumn = 3, Function = 4, Default = 5 }
-    public enum MetadataCheckInCommentOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties }
+    public enum MetadataCheckInCommentOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties, IncludeMetadataCheckInComments }
     public enum MetadataApproverCommentOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties }
-    public enum MetadataContentApprovalStatusOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties }
+    public enum MetadataContentApprovalStatusOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties, DoNothing }
     public enum AlternatevlaueType { User, Profile }
 
     public class MetadataSettings
@@ -44,12 +44,22 @@ namespace Pelvera.DMS.Controls
     {
         public string Destination, type, Source, DefaultValue;
 
+        public MappingColumns()
+        {
+        }
+
         public MappingColumns(string destination, string type, string source, string defaultValue)
         {
             Destination = destination;
             this.type = type;
             Source = source;
             DefaultValue = defaultValue;
+        }
+
+        /// <summary>The task upgrader builds its rows as Pelvera.DocKIT.Controls.MappingColumns; they carry the same four values.</summary>
+        public static implicit operator MappingColumns(Pelvera.DocKIT.Controls.MappingColumns column)
+        {
+            return column == null ? null : new MappingColumns(column.Destination, column.type, column.Source, column.DefaultValue);
         }
     }
 
@@ -58,10 +68,54 @@ namespace Pelvera.DMS.Controls
         public List<MappingColumns> Columns = new List<MappingColumns>();
     }
 
-    public class MappingSettings
+    /// <summary>
+    /// A column mapping template, stored as a file of its own under the column mapping templates folder
+    /// (Pelvera.DocKIT.MappingBase.MappingSettingsFile) and named by the task that uses it.
+    /// </summary>
+    public class MappingSettings : Pelvera.DocKIT.MappingBase
     {
         public MetadataSettings MetadataSettings = new MetadataSettings();
         public ColumnMapping ColumnMapping = new ColumnMapping();
+
+        public MappingSettings()
+            : base("")
+        {
+        }
+
+        internal MappingSettings(string templateName)
+            : base(templateName)
+        {
+        }
+
+        /// <summary>True when the last CreateInstance loaded a template that was saved before.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public static bool IsSavedExistingTemplate { get; set; }
+
+        /// <summary>
+        /// Loads the saved template of that name when it exists; otherwise a new, empty template with that
+        /// name. This product keeps one template store, so the online-template flag picks no other folder.
+        /// </summary>
+        public static MappingSettings CreateInstance(string templateName, bool isO365Template)
+        {
+            MappingSettings settings;
+            if (!string.IsNullOrEmpty(templateName) && System.IO.File.Exists(GetTemplateFile(templateName)))
+            {
+                settings = Pelvera.Windows.Application.Data.XmlSerializationManager<MappingSettings>.Deserialize(GetTemplateFile(templateName));
+                settings.TemplateName = templateName;
+                IsSavedExistingTemplate = true;
+            }
+            else
+            {
+                settings = new MappingSettings(templateName);
+                IsSavedExistingTemplate = false;
+            }
+            return settings;
+        }
+
+        public void Save()
+        {
+            Pelvera.Windows.Application.Data.XmlSerializationManager<MappingSettings>.Serialize(this, MappingSettingsFile);
+        }
 
         /// <summary>The mapping type as the task stores it: the column's own type text.</summary>
         public static string GetCustomMappingValue(string type)

@@ -32,7 +32,9 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         SameColumnName,
         ExcelOverride,
         AppendToExcelValue,
-        UseModel
+        UseModel,
+        UseMappingTemplate,
+        UpdateWithoutMapping
     }
 
     public enum MetadataOptions
@@ -40,7 +42,9 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         DoNotImport,
         ImportAll,
         ImportSelected,
-        IgnoreSelected
+        IgnoreSelected,
+        SetMetadataValueAsBlank,
+        DoNotSetMetadataValues
     }
 
     public enum SiteCredentialType

@@ -7,7 +7,7 @@ using System.Data;
 using System.Data.OleDb;
 using Pelvera.Common.AllListSettings;
 using Pelvera.Windows.Application.Logging;
-using Pelvera.Windows.Application.Utils;
+using Pelvera.DocKIT.AllList.Updating.Model;
 using Microsoft.SharePoint.Client;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using System.Web;

@@ -3,6 +3,8 @@ using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.DMS;
 using Pelvera.DMS.Controls;
+using Pelvera.DocKIT.Controls;
+using Pelvera.DocKIT.AllList.Updating.Model;
 
 namespace Pelvera.Dockit.AllList.Updating.Model
 {
@@ -178,7 +180,8 @@ namespace Pelvera.Dockit.AllList.Updating.Model
         public List<string> Columns = new List<string>();
 
         [System.Xml.Serialization.XmlAttribute]
-        public FillInFieldAppendType AllowFillInSettings = FillInFieldAppendType.Replace;
+        // 032's FillInFieldAppendType has no Replace member (yet); its first value stands in.
+        public FillInFieldAppendType AllowFillInSettings = default(FillInFieldAppendType);
 
         #endregion
     }

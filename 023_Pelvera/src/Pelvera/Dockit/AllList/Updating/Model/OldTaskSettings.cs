@@ -5,15 +5,13 @@ using System.Windows.Forms;
 using System.Xml.Serialization;
 using Pelvera.Common.Settings;
 using Pelvera.Common.PicklistBuilder;
-using Pelvera.Common.TemplateManager;
 using Pelvera.SharePoint.DMS.Filtration;
-using Pelvera.SharePoint.DMS.Filtration.Expressions;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using Pelvera.SharePoint.DMS.Metadata;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Data;
 using Pelvera.Windows.TaskManager;
-using Pelvera.Windows.Application.Utils;
+using Pelvera.DocKIT.AllList;
+using Pelvera.DocKIT.AllList.Updating.Model;
 
 namespace Pelvera.Dockit.AllList.Updating.Model
 {
@@ -216,13 +214,13 @@ namespace Pelvera.Dockit.AllList.Updating.Model
         /// UpdateItems, are not saved.
         /// </summary>
         [XmlElement]
-        public FileOptions FileOptions = new FileOptions();
+        public Pelvera.DocKIT.AllList.Updating.Model.FileOptions FileOptions = new Pelvera.DocKIT.AllList.Updating.Model.FileOptions();
 
         [XmlElement]
-        public LookupDataFile Lookup = new LookupDataFile();
+        public OldLookupDataFile Lookup = new OldLookupDataFile();
 
         [XmlElement]
-        public MetadataSettings Metadata = new MetadataSettings();
+        public OldMetadataSettings Metadata = new OldMetadataSettings();
 
         [XmlElement]
         public BatchFileOptions BatchOptions = new BatchFileOptions();

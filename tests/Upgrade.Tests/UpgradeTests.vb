@@ -1,0 +1,104 @@
+Imports System.IO
+Imports System.Threading
+Imports Pelvera.Windows.Application.Logging
+Imports Xunit
+
+' The data root, the log writer and the scheduler store are process-wide state.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The upgrade wizard's job: the progress page upgrades the chosen tasks of an older version into the
+''' current tasks folder (after the program's licence check, which the wizard pages run behind).
+''' </summary>
+Public Class UpgradeTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String
+
+    Public Sub New()
+        _folder = Path.Combine(Path.GetTempPath(), "upgrade-tests-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(_folder)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(_folder, "Current"))
+        Environment.SetEnvironmentVariable(VSSSCHEDULEMGR.JobScheduler.StoreVariable, _folder)
+        Dim writer As IErrorLogWriter = ErrorLog.CreateErrorLogWriter(LogFileType.Text)
+        writer.ProductName = "Upgrade"
+        writer.ProductLongName = "Upgrade Tests"
+        writer.ProductVersion = "1.0"
+        writer.ErrorLogPath = _folder
+        ' As the program sets it at start: the page's worker reports progress from its own thread.
+        System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
+        Environment.SetEnvironmentVariable(VSSSCHEDULEMGR.JobScheduler.StoreVariable, Nothing)
+        Try
+            Directory.Delete(_folder, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    ''' <summary>The wizard's callback: the report page follows when the upgrade has finished.</summary>
+    Private Class Completion
+        Implements Global.Callbacks.ICallbackHandler
+
+        Public ReadOnly Performed As New ManualResetEventSlim(False)
+
+        Public Sub Perform() Implements Global.Callbacks.ICallbackHandler.Perform
+            Performed.Set()
+        End Sub
+
+        Public Sub Finish() Implements Global.Callbacks.ICallbackHandler.Finish
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub OldImportTaskIsUpgradedWithItsMappingAndLoadsBack()
+        ' An older version's tasks folder with one import task that sets metadata from a file.
+        Dim oldTasks As String = Path.Combine(_folder, "Old", "Tasks")
+        Dim oldTask As New Pelvera.Dockit.Importing.Model.OldTaskSettings("", "LegacyImport")
+        oldTask.TaskName = "Alpha"
+        oldTask.TaskSettingsPath = Path.Combine(oldTasks, "Alpha")
+        oldTask.Metadata.MetadataFile = "C:\Data\alpha.xlsx"
+        oldTask.Metadata.MetadataSheet = "Sheet1"
+        oldTask.Metadata.ImportFileCreatedDate = True
+        Assert.True(oldTask.Save(False))
+        ' Its naming rules (character-mapping profiles) beside the tasks.
+        File.WriteAllText(Path.Combine(oldTasks, "NamingRules.XML"), "<Profiles><Profile Name=""Legacy"" /></Profiles>")
+
+        ' What the location and selection pages leave in the shared options.
+        Dim options As New Global.Options.AppOptions()
+        options._targetPath = oldTasks
+        options._outputFolder = Path.Combine(_folder, "Old", "Output")
+        options._fontSize = 5
+        options._parameters.Add("Alpha", "Alpha_new")
+
+        Dim completion As New Completion()
+        Dim page As New Global.Upgrade.UpgradeProgressView("Progress", options, completion)
+        ' StartUpgrade runs the page's work on a thread of its own.
+        Dim worker As New Thread(AddressOf page.RunUpgradeThread)
+        worker.Start()
+        Assert.True(completion.Performed.Wait(TimeSpan.FromMinutes(2)), "the upgrade did not finish")
+
+        Dim reportRow As DataRow = options._resultTable.Rows.Find("Alpha")
+        Assert.NotNull(reportRow)
+        Assert.Equal(Pelvera.DMS.Constants.DMS_ACTIVITY_ERRORS_STATUS_SUCCESS, reportRow("Status").ToString())
+        Assert.Equal("Alpha_new", reportRow("DestinationName").ToString())
+
+        ' The upgraded task loads from the current tasks folder, its metadata now mapped through a template.
+        Dim upgraded As New Pelvera.Dockit.Importing.Model.TaskSettings("Alpha_new", "LegacyImport")
+        Assert.Equal(Pelvera.DMS.Constants.SOURCE_TASK_NAME & "Alpha", upgraded.SourceTaskName)
+        Assert.Equal("C:\Data\alpha.xlsx", upgraded.MappingMetadata.MetadataFile)
+        Assert.Equal("Sheet1", upgraded.MappingMetadata.MetadataSheet)
+        Assert.Equal(Pelvera.Dockit.Importing.Model.ColumnMappingOptions.UseMappingTemplate, upgraded.MappingMetadata.ColumnMappingOptions)
+        Assert.Equal("Alpha_new", upgraded.MappingMetadata.TemplateName)
+
+        Dim template As Pelvera.DMS.Controls.MappingSettings = Pelvera.DMS.Controls.MappingSettings.CreateInstance("Alpha_new", False)
+        Assert.True(Pelvera.DMS.Controls.MappingSettings.IsSavedExistingTemplate)
+        Assert.True(template.MetadataSettings.ImportFileCreatedDate)
+
+        ' The naming rules follow into the current config folder.
+        Assert.True(File.Exists(Path.Combine(Pelvera.DMS.TaskManager.ConfigFolderPath, "NamingRules.XML")))
+    End Sub
+End Class
