@@ -4,6 +4,7 @@
 //   GET  _api/web/webs                                      -> Atom feed of sub-webs (d:Id, d:Url, d:Title)
 //   POST _api/web/GetFolderByServerRelativeUrl('f')/Files/add(url='n',overwrite=true)  -> uploads the body
 //   GET  _api/search/query?querytext='…'                    -> d:query result table (d:Rows/d:element/d:Cells)
+//   lists, items, files, versions and attachments: RestItems.cs
 using System;
 using System.Globalization;
 using System.Linq;
@@ -101,6 +102,8 @@ namespace SharePointServer
                 req.WriteText(200, "application/xml;charset=utf-8", SearchService.RestResult(req, web, packet));
                 return;
             }
+            if (RestItems.TryHandle(req, web, tail))
+                return;
             Error(req, 400, "-1, Microsoft.SharePoint.Client.InvalidClientQueryException", "The expression \"" + tail + "\" is not valid.");
         }
 

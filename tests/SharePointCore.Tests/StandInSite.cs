@@ -12,7 +12,7 @@ namespace SharePointCore.Tests
 {
     /// <summary>
     /// Runs the SharePoint stand-in server on 127.0.0.1 over a fresh store with one site
-    /// (/sites/test), a document library with a file, a version and a list item with an attachment.
+    /// (/sites/test), a document library with a file, an earlier version of it and a list item with an attachment.
     /// </summary>
     public sealed class StandInSite : IDisposable
     {
@@ -44,6 +44,9 @@ namespace SharePointCore.Tests
             string filePath = library.DiskPath("/sites/test/Shared Documents/report.txt");
             Directory.CreateDirectory(Path.GetDirectoryName(filePath));
             File.WriteAllText(filePath, "hello quarterly numbers");
+            string history = SharePointServer.StoreAccess.HistoryPath(library, (int)file["Id"], "1.0");
+            Directory.CreateDirectory(Path.GetDirectoryName(history));
+            File.WriteAllText(history, "hello");
             LibraryId = library.Id;
 
             var tasks = SiteStore.CreateList(web, "Tasks", 107);
