@@ -3,9 +3,11 @@ namespace App.Resources
 {
     internal sealed partial class StringTable
     {
+        internal static string DefaultJobId() => nameof(DefaultJobId);
         internal static string LineTerminator() => nameof(LineTerminator);
         internal static string NameConflictResolver() => nameof(NameConflictResolver);
         internal static string ReadCommitMessage() => nameof(ReadCommitMessage);
+        internal static string ReadDelimiter() => nameof(ReadDelimiter);
         internal static string ReadProcessMethodName() => nameof(ReadProcessMethodName);
         internal static string ReadSearchPattern() => nameof(ReadSearchPattern);
         internal static string ReadUserTagName() => nameof(ReadUserTagName);

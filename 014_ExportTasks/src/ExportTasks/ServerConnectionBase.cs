@@ -1,5 +1,6 @@
 using System.Net;
 using Pelvera.SharePoint.Core;
+using SPAuthenticationMode = Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode;
 
 namespace ExportTasks
 {

@@ -21,7 +21,7 @@ using Metrics;
 using SessionContext;
 using ObjectKind = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType;
 using SourceProvider = Pelvera.SharePoint.Remoting.RequestManagement.StsProvider;
-using AuthMode = Pelvera.SharePoint.Core.SPAuthenticationMode;
+using AuthMode = Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode;
 using SPBaseType = Pelvera.SharePoint.Core.SPBaseType;
 using MetadataKind = Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataType;
 using SiteOption = Pelvera.SPListX.Exporting.Model.SiteOptions.ExportSiteOption;
