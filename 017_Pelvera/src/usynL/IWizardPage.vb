@@ -2,7 +2,7 @@ Namespace usynL
 ''' <summary>
 ''' Lifecycle contract for one wizard page; Validate reports whether its input is acceptable.
 ''' </summary>
-Public Interface IWizardPage
+Partial Public Interface IWizardPage
 
     Sub Initialize()
     Sub Load()
