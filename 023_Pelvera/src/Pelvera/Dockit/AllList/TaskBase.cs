@@ -7,7 +7,7 @@ namespace Pelvera.DocKIT.AllList
     /// saved with or without its schedule.
     /// </summary>
     [XmlType("AllListTaskBase")]
-    public abstract class TaskBase : Pelvera.DocKIT.TaskBase
+    public abstract partial class TaskBase : Pelvera.DocKIT.TaskBase
     {
         protected TaskBase(string taskName, string taskType) : base(taskName, taskType)
         {

@@ -36,6 +36,10 @@ Namespace Pelvera.SharePoint.Remoting
         DoNotAddNewValues = 0
         AlwaysAddNewValues = 1
         UseSharePointDefault = 2
+        Replace = 3
+        ' The names that 022's fill-in settings dialog uses for the first two choices.
+        AddNewValuesRegardless = AlwaysAddNewValues
+        AddNewValuesOnlyFillInChoiceEnabled = UseSharePointDefault
     End Enum
 #End Region
 

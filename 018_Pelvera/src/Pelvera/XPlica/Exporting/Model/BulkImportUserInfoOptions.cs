@@ -15,7 +15,10 @@ namespace Pelvera.XPlica.Exporting.Model
         {
             ImportAll = 0,
             ReplaceUserWithSystemAccount = 1,
-            None=2
+            None=2,
+            // The names that the bulk user information page uses.
+            KeepSourceUserInformation = ImportAll,
+            SetToSystemAccount = ReplaceUserWithSystemAccount
         }
     }
 }

@@ -54,7 +54,13 @@ namespace Pelvera.XPlica.Exporting.Model
         /// <summary>
         /// Interprets that the content type value will be available as value in the meta data file. 
         /// </summary>
-        FromMetadata
+        FromMetadata,
+        // The names that 039's content type page uses; it reads them as its combo box index + 1, so
+        // they stand at these values (ClearContent, the second choice, at FromSharePoint's place).
+        NoChange = UseDefault,
+        AssignContent = Specified,
+        ClearContent = FromSharePoint,
+        AssignMetadata = FromMetadata
     };
 
     /// <summary>
@@ -65,7 +71,11 @@ namespace Pelvera.XPlica.Exporting.Model
     {
         None,
         SharePointColumn,
-        MetadataFileColumn
+        MetadataFileColumn,
+        // The names that 039's system dates page uses.
+        NotAssigned = None,
+        AssignFromSource = SharePointColumn,
+        AssignFromMetadataFile = MetadataFileColumn
     }
 
     /// <summary>

@@ -41,7 +41,9 @@ namespace Pelvera.XPlica.Exporting.Model
             LeaveAsIs,
             KeepSourceVersioningSystem,
             MajorCheckIn,
-            MinorCheckIn
+            MinorCheckIn,
+            // The name that 039's document versioning page uses.
+            UseSourceVersioning = KeepSourceVersioningSystem
         }
 
         public enum ExistingFileSettingsOptions
@@ -60,7 +62,14 @@ namespace Pelvera.XPlica.Exporting.Model
             SpecificVersions,
             LastNVersions,
             LastNDaysVersions,
-            LatestVersion
+            LatestVersion,
+            // The names that 039's version settings page uses (upper case; its summary page writes All).
+            ALL = AllVersions,
+            NEW = NewVersions,
+            RANGE = SpecificVersions,
+            NRANGE = LastNVersions,
+            NDAYRANGE = LastNDaysVersions,
+            LATEST = LatestVersion
         }
 
 

@@ -16,7 +16,11 @@ namespace Pelvera.XPlica.Exporting.Model
             All = 0,
             CurrentVersion = 1,
             LastMajor = 2,
-            LastMajorAndMinor = 3
+            LastMajorAndMinor = 3,
+            // The names that the bulk export version page uses.
+            AllVersion = All,
+            LastMajorVersion = LastMajor,
+            LastMajorMinorVersion = LastMajorAndMinor
         }
     }
     
@@ -33,7 +37,10 @@ namespace Pelvera.XPlica.Exporting.Model
         {
             All = 0,
             None = 1,
-            WssOnly = 2
+            WssOnly = 2,
+            // The names that the bulk security page uses.
+            ImportAll = All,
+            ImportAllExceptWssOnly = WssOnly
         }
     }
 
@@ -50,7 +57,11 @@ namespace Pelvera.XPlica.Exporting.Model
         {
             Append = 0,
             Ignore = 1,
-            Overwrite = 2
+            Overwrite = 2,
+            // The names that the bulk overwrite page uses.
+            AppendVersion = Append,
+            IgnoreVersion = Ignore,
+            OverWriteVersion = Overwrite
         }
     }
 }

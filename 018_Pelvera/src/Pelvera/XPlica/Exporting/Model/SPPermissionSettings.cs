@@ -43,21 +43,29 @@ namespace Pelvera.XPlica.Exporting.Model
         public enum PermissionOption
         {
             Migrate = 0,
-            DoNotMigrate = 1
+            DoNotMigrate = 1,
+            // The names that 039's permissions page uses.
+            yes = Migrate,
+            no = DoNotMigrate
         }
 
         public enum updateObjectsOption
         {
             Update = 0,
             Ignore = 1,
-            Overwrite = 2
+            Overwrite = 2,
+            doNotUpdateIfAvailable = Ignore,
+            updateIfAvailable = Update,
+            OverWriteIfAvailable = Overwrite
         }
 
         public enum ListInheritanceOption
         {
             MaintainAsInSource = 0,
             Inherit = 1,
-            BreakInheritance = 2
+            BreakInheritance = 2,
+            maintainInheritance = MaintainAsInSource,
+            assignPermissionsOnTarget = Inherit
         }
 
         /// <summary>

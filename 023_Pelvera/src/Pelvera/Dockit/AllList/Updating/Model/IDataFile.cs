@@ -20,5 +20,7 @@ namespace Pelvera.Dockit.AllList.Updating.Model
         OleDbConnection Connection { get; set; }
         OleDbDataAdapter Adapter { get; set; }
         void CloseConnection();
+        void ReadPage(int startIndex, int count, bool closeConnection);
+        long GetTotalRowCount(out string errorMessage);
     }
 }

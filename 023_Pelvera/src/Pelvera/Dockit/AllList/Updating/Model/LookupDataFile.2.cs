@@ -21,7 +21,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
     /// </summary>
     [XmlType("LookupFileOptions",
         Namespace = "http://schemas.pelvera.com/DocKIT2010/lookupfile/")]
-    public class LookupDataFile : ReplacementDataFile, ICSVManager
+    public partial class LookupDataFile : ReplacementDataFile, ICSVManager
     {
         #region MEMBERS
 

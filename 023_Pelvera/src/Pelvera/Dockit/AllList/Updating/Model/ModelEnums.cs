@@ -14,7 +14,28 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         DeleteAttachments,
         OverwriteItem,
         OverwriteVersion,
-        OverWriteVersion = OverwriteVersion
+        OverWriteVersion = OverwriteVersion,
+        // The choices of 022's update, file-version, mapping and summary pages.
+        AddVersion,
+        Overwrite,
+        Replace,
+        UpdateActionColumn,
+        NotAvailable,
+        InsertNewItems,
+        UpdateWithTracking,
+        UpdateWithoutTracking,
+        OverwriteItems,
+        UpdateWithOutFileVersion,
+        CheckinItemOnlyAsNewVersion,
+        DoNotTakeAnyAction,
+        Mixed,
+        NoData,
+        RowData,
+        UnapprovedState,
+        MoveItem,
+        CopyItem,
+        Moved,
+        Resubmit
     }
 
     public enum FailSafeActionType
@@ -44,12 +65,23 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         ImportSelected,
         IgnoreSelected,
         SetMetadataValueAsBlank,
-        DoNotSetMetadataValues
+        DoNotSetMetadataValues,
+        // How a metadata value meets the one already on the item (022's summary and mapping pages).
+        RetainExistingItems,
+        OverwriteExistingItems,
+        AppendToExistingItems,
+        AppendTextAtTop,
+        ColumnMapping
     }
 
     public enum SiteCredentialType
     {
         LoggedinUser,
-        Self
+        Self,
+        // The credential choices of 022's task settings and summary pages.
+        Default,
+        Interactive,
+        Provided,
+        ContextName
     }
 }

@@ -180,8 +180,7 @@ namespace Pelvera.Dockit.AllList.Updating.Model
         public List<string> Columns = new List<string>();
 
         [System.Xml.Serialization.XmlAttribute]
-        // 032's FillInFieldAppendType has no Replace member (yet); its first value stands in.
-        public FillInFieldAppendType AllowFillInSettings = default(FillInFieldAppendType);
+        public FillInFieldAppendType AllowFillInSettings = FillInFieldAppendType.Replace;
 
         #endregion
     }

@@ -62,7 +62,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
 
         [XmlArray("FieldNameCollection")]
         [XmlArrayItem("FieldName")]
-        public List<FieldNameCollection> FieldNameCollection = new List<FieldNameCollection>();
+        public List<FieldNameCollection> FieldNameCollection { get; set; } = new List<FieldNameCollection>();
 
         [XmlArray("ErrorNumbers")]
         [XmlArrayItem("ErrorCode")]
