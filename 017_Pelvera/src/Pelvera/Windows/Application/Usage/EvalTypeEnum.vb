@@ -26,5 +26,7 @@ Namespace Pelvera.Windows.Application.Usage
         Unregistered = 109
         CorporateEval = 110
         NoEval = 111
+        Licensed = 112
+        TrialEvaluation = 113
     End Enum
 End Namespace
