@@ -2532,5 +2532,48 @@ Friend NotInheritable Class ReportStrings
     Friend Shared Function lg_varwmviversion() As String
         Return NameOf(lg_varwmviversion)
     End Function
+    Friend Shared Function ªЦ() As String
+        Return NameOf(ªЦ)
+    End Function
+    Friend Shared Function ªЬ() As String
+        Return NameOf(ªЬ)
+    End Function
+    Friend Shared Function ªж() As String
+        Return NameOf(ªж)
+    End Function
+    Friend Shared Function ªз() As String
+        Return NameOf(ªз)
+    End Function
+    Friend Shared Function ªр() As String
+        Return NameOf(ªр)
+    End Function
+    Friend Shared Function ªс() As String
+        Return NameOf(ªс)
+    End Function
+    Friend Shared Function ªт() As String
+        Return NameOf(ªт)
+    End Function
+    Friend Shared Function ªу() As String
+        Return NameOf(ªу)
+    End Function
+    Friend Shared Function ªф() As String
+        Return NameOf(ªф)
+    End Function
+    Friend Shared Function ªч() As String
+        Return NameOf(ªч)
+    End Function
+    Friend Shared Function ªш() As String
+        Return NameOf(ªш)
+    End Function
+    Friend Shared Function ªъ() As String
+        Return NameOf(ªъ)
+    End Function
+    Friend Shared Function Ә() As String
+        Return NameOf(Ә)
+    End Function
+    Friend Shared Function Ө() As String
+        Return NameOf(Ө)
+    End Function
+
 End Class
 End Namespace

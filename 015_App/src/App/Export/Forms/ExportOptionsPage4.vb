@@ -134,7 +134,7 @@ Partial Public Class ExportOptionsPage4
                     Case ViewOptions.ExportViewOption.Selected
                         SpecifiedViewOption.Checked = True
                         SelectedViewsTextBox.Text = String.Empty
-                        For Each viewName In exportTaskSettings.ViewOptions.ViewNames
+                        For Each viewName As String In exportTaskSettings.ViewOptions.ViewNames
                             viewName = viewName.Trim
                             If viewName <> String.Empty Then
                                 SelectedViewsTextBox.AppendText(viewName & Environment.NewLine)

@@ -83,7 +83,7 @@ Friend Class ViewOptionsPage
                     SelectedViewsTextBox.SelectionStart = 0
             End Select
         Catch oException As Exception
-            Logging.LogManager.Instance.WriteToLog("ViewOptionsPage.Load", 61028, oException.Message)
+            Logging.LogManager.Instance.WriteToLog("ViewOptionsPage.Load", CStr(61028), oException.Message)
         Finally
             MyBase.Load()
             ' Set in Finally so the page counts as changed even when loading fails.
@@ -142,7 +142,7 @@ Friend Class ViewOptionsPage
                 Next
             End If
         Catch oException As Exception
-            Logging.LogManager.Instance.WriteToLog("ViewOptionsPage.Save", 61035, oException.Message)
+            Logging.LogManager.Instance.WriteToLog("ViewOptionsPage.Save", CStr(61035), oException.Message)
         Finally
             Me.Navigator.IsDirty = True
             MyBase.Save()

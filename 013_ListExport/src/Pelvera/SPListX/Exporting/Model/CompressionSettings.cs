@@ -67,6 +67,16 @@ namespace Pelvera.SPListX.Exporting.Model
 
         public bool EnableDocumentSetPackaging = true;
 
+        /// <summary>
+
+        /// Enable Packaging of list item attachments
+
+        /// </summary>
+
+        [XmlAttributeAttribute]
+
+        public bool EnableAttachmentPackaging = false;
+
     }
 
 }

@@ -157,7 +157,13 @@ namespace Pelvera.SPListX.Exporting.Model
 
             Column,
 
-            View
+            View,
+
+            ColumnBased = Column,
+
+            ViewBased = View,
+
+            Metadata = Column
 
         }
 
@@ -173,7 +179,23 @@ namespace Pelvera.SPListX.Exporting.Model
 
             ExportAllUserDefined,
 
-            ExportSelected
+            ExportSelected,
+
+            AllColumns = ExportAll,
+
+            All = ExportAll,
+
+            ExportAllColumns = ExportAll,
+
+            ExportUserDefinedColumns = ExportAllUserDefined,
+
+            AllUserDefinedColumns = ExportAllUserDefined,
+
+            ExportAllUserDefinedColumns = ExportAllUserDefined,
+
+            ExportSelectedColumns = ExportSelected,
+
+            Specified = ExportSelected
 
         }
 
@@ -197,7 +219,15 @@ namespace Pelvera.SPListX.Exporting.Model
 
             XML = 4,
 
-            XMLDTD = 5
+            XMLDTD = 5,
+
+            Csv = CSV,
+
+            Mdb = MDB,
+
+            Excel = XLSX,
+
+            Xml = XML
 
         }
 
@@ -226,6 +256,10 @@ namespace Pelvera.SPListX.Exporting.Model
             UseFileNameMask = 7,
 
             UseFileNameMaskWithView = 8,
+
+            Default = UseFileNameMaskWithView,
+
+            NameOnly = UseFileNameMask,
 
         }
 

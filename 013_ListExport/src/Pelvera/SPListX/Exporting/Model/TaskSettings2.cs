@@ -194,7 +194,10 @@ namespace Pelvera.SPListX.Exporting.Model
             /// <summary>
             /// Export Latest versions of the document.
             /// </summary>
-            LatestVersion
+            LatestVersion,
+            // The same members under the names the export pages use.
+            All = AllVersions,
+            Latest = LatestVersion
         }
     }
 
@@ -321,7 +324,16 @@ namespace Pelvera.SPListX.Exporting.Model
             /// <summary>
             /// Represents the ExportSelectedViews.
             /// </summary>
-            ExportSelectedViews
+            ExportSelectedViews,
+            // The same members under the names the export pages use.
+            NoViewOption = DoNotExportView,
+            DefaultView = ExportDefaultView,
+            AllViews = ExportAllViews,
+            AllView = ExportAllViews,
+            All = ExportAllViews,
+            SpecifyViews = ExportSelectedViews,
+            SpecifiedView = ExportSelectedViews,
+            Selected = ExportSelectedViews
         }
     }
 }

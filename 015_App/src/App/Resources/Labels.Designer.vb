@@ -1,0 +1,33 @@
+Option Strict On
+Option Explicit On
+
+Namespace App.Resources
+
+    '''<summary>Strongly-typed access to the Labels resources of the export pages (App\Resources\Labels.resx).</summary>
+    Friend Class Labels
+
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+
+        Private Sub New()
+        End Sub
+
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    resourceMan = New Global.System.Resources.ResourceManager("Pelvera.SPListX.UI.App.Resources.Labels", GetType(Labels).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+
+        Friend Shared ReadOnly Property ViewSubTitle20() As String
+            Get
+                Return ResourceManager.GetString("ViewSubTitle20", Culture)
+            End Get
+        End Property
+
+    End Class
+
+End Namespace
