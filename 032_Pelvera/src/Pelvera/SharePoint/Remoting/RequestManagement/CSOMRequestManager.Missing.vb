@@ -78,6 +78,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Dim itemResult As New ListItemRequestResult(name, FieldText(ValueOf(values, "Title")), FieldText(ValueOf(values, "FileRef")), CStr(item.Id), isFolder)
                         itemResult.ListItemAllFieldsText = texts
                         itemResult.ListItemAllFields = values
+                        itemResult.ListItem = item
                         itemResult.ListUrl = list.RootFolder.ServerRelativeUrl
                         itemResult.ItemCount = total
                         itemResult.BatchItemCount = total
