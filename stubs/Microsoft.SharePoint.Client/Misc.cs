@@ -429,6 +429,7 @@ namespace Microsoft.Online.SharePoint.TenantAdministration
             {
                 var web = SiteStore.OpenWeb(new Uri(siteUrl));
                 if (web == null) throw ServerException.NotFound("Cannot get site " + siteUrl + ".");
+                if (string.IsNullOrEmpty(loginName)) throw new ServerException("The user does not exist or is not unique.");
                 var site = web.Site;
                 var u = site.EnsureUser(loginName, null, null);
                 u["IsSiteAdmin"] = isSiteAdmin;
