@@ -115,6 +115,7 @@ namespace SharePointServer
             d["permissions.asmx"] = PermissionsService.Invoke;
             d["search.asmx"] = SearchService.Invoke;
             d["spsearch.asmx"] = SearchService.Invoke;
+            d["taxonomyclientservice.asmx"] = TaxonomyClientService.Invoke;
             return d;
         }
 

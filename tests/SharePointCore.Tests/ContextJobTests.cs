@@ -12,8 +12,8 @@ using Xunit;
 namespace SharePointCore.Tests
 {
     /// <summary>
-    /// Jobs that run through a connected SPClaimsContext: managed-metadata terms (client library)
-    /// and keyword search (search.asmx), against the stand-ins.
+    /// Jobs that run through a connected SPClaimsContext: managed-metadata terms (client library and
+    /// TaxonomyClientService.asmx) and keyword search (search.asmx), against the stand-ins.
     /// </summary>
     [Collection("StandIn")]
     public class ContextJobTests
@@ -55,6 +55,12 @@ namespace SharePointCore.Tests
                 bool added = taxonomy.AddTerm(parentId, "Finance", out Pelvera.SharePoint.Core.Term term);
                 Assert.True(added);
                 Assert.Equal("Finance", term.TermLabel);
+
+                // Read back through the taxonomy web service: the term set is loaded afresh after the add.
+                var read = taxonomy.GetTerm("Finance");
+                Assert.NotNull(read);
+                Assert.Equal(term.TermGuid, read.TermGuid);
+                Assert.Equal("Finance", read.TermLabel);
             }
 
             using (var ctx = new ClientContext(site.WebUrl))
@@ -64,6 +70,34 @@ namespace SharePointCore.Tests
                 ctx.Load(terms);
                 ctx.ExecuteQuery();
                 Assert.Contains(terms, t => t.Name == "Finance");
+            }
+        }
+
+        [Fact]
+        public async Task TermPathPicksTheTermUnderThatParent()
+        {
+            Guid storeId, setId = Guid.NewGuid(), salesEurope = Guid.NewGuid(), supportEurope = Guid.NewGuid();
+            using (var ctx = new ClientContext(site.WebUrl))
+            {
+                var store = TaxonomySession.GetTaxonomySession(ctx).GetDefaultSiteCollectionTermStore();
+                ctx.Load(store);
+                ctx.ExecuteQuery();
+                storeId = store.Id;
+                var set = store.CreateGroup("Regions", Guid.NewGuid()).CreateTermSet("Teams", setId, 1033);
+                set.CreateTerm("Sales", 1033, Guid.NewGuid()).CreateTerm("Europe", 1033, salesEurope);
+                set.CreateTerm("Support", 1033, Guid.NewGuid()).CreateTerm("Europe", 1033, supportEurope);
+                store.CommitAll();
+                ctx.ExecuteQuery();
+            }
+
+            using (SPClaimsContext context = await ConnectAsync())
+            {
+                var taxonomy = new TaxonomyService(context, context.Web, storeId.ToString(), setId.ToString());
+                var read = taxonomy.GetTerm("Support|Europe");
+                Assert.NotNull(read);
+                Assert.Equal(supportEurope.ToString(), read.TermGuid);
+                Assert.Equal("Support|Europe", read.TermPath);
+                Assert.Null(taxonomy.GetTerm("Marketing|Asia"));
             }
         }
 
