@@ -373,7 +373,8 @@ namespace Microsoft.SharePoint.Client
         public ClientRuntimeContext Context { get; private set; }
         public object Tag { get; set; }
         public string TypedObjectPath { get { return GetType().Name; } }
-        public bool? ServerObjectIsNull { get { return null; } }
+        /// <summary>False once the object was read from the store; unknown (null) before it is loaded.</summary>
+        public bool? ServerObjectIsNull { get { return Loaded ? (bool?)false : null; } }
 
         internal ClientContext Ctx { get { return (ClientContext)Context; } }
 
