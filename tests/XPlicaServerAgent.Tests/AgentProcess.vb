@@ -22,6 +22,12 @@ Public NotInheritable Class AgentProcess
         StoreRoot = Path.Combine(WorkFolder, "store")
         Directory.CreateDirectory(StoreRoot)
         agentProcess = Start(Port)
+        ' An agent left over from an earlier test host may still hold the single-instance lock for a
+        ' moment; a start that ends at once without answering is tried once more.
+        If agentProcess.WaitForExit(5000) Then
+            Threading.Thread.Sleep(5000)
+            agentProcess = Start(Port)
+        End If
         If Not WaitUntilAnswering(TimeSpan.FromSeconds(60)) Then
             StopAgent()
             Throw New InvalidOperationException("The agent did not answer on port " & Port & If(agentProcess.HasExited, " (it ended with exit code " & agentProcess.ExitCode & ")", "") & "; its output is in " & WorkFolder)
