@@ -22,8 +22,8 @@ Public NotInheritable Class AgentProcess
         StoreRoot = Path.Combine(WorkFolder, "store")
         Directory.CreateDirectory(StoreRoot)
         agentProcess = Start(Port)
-        ' An agent left over from an earlier test host may still hold the single-instance lock for a
-        ' moment; a start that ends at once without answering is tried once more.
+        ' A start that ends at once without answering (seen when the display was not ready, or a
+        ' leftover instance held the single-instance lock) is tried once more.
         If agentProcess.WaitForExit(5000) Then
             Threading.Thread.Sleep(5000)
             agentProcess = Start(Port)
