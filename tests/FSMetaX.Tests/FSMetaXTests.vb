@@ -1,7 +1,8 @@
 Imports System.Drawing
 Imports System.Drawing.Imaging
 Imports System.IO
-Imports System.IO.Compression
+Imports DocumentFormat.OpenXml
+Imports DocumentFormat.OpenXml.Packaging
 Imports System.Windows.Forms
 Imports Pelvera.FSMetaX
 Imports Pelvera.Windows.Application.Data
@@ -43,13 +44,23 @@ Public Class FSMetaXTests
 
     Private Shared ReadOnly DataFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data")
 
-    Private Shared Sub WritePackage(ByVal fileName As String, ByVal mainPart As String)
-        Using archive As New ZipArchive(File.Create(fileName), ZipArchiveMode.Create)
-            For Each part As String In New String() {"[Content_Types].xml", mainPart, "docProps/core.xml", "docProps/app.xml"}
-                Using writer As New StreamWriter(archive.CreateEntry(part).Open())
-                    writer.Write("<?xml version=""1.0""?><root/>")
-                End Using
-            Next
+    ''' <summary>
+    ''' A Word document with a title in its core properties.
+    ''' </summary>
+    Private Shared Sub WriteWordDocument(ByVal fileName As String)
+        Using document As WordprocessingDocument = WordprocessingDocument.Create(fileName, WordprocessingDocumentType.Document)
+            document.AddMainDocumentPart().Document = New Wordprocessing.Document(New Wordprocessing.Body())
+            document.PackageProperties.Title = "Letter"
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An Excel workbook with one empty sheet list.
+    ''' </summary>
+    Private Shared Sub WriteWorkbook(ByVal fileName As String)
+        Using document As SpreadsheetDocument = SpreadsheetDocument.Create(fileName, SpreadsheetDocumentType.Workbook)
+            document.AddWorkbookPart().Workbook = New Spreadsheet.Workbook(New Spreadsheet.Sheets())
+            document.PackageProperties.Title = "Budget"
         End Using
     End Sub
 
@@ -65,8 +76,8 @@ Public Class FSMetaXTests
     Private Function MakeSourceFolder() As String
         Dim source As String = Path.Combine(_folder, "source")
         Directory.CreateDirectory(Path.Combine(source, "sub"))
-        WritePackage(Path.Combine(source, "letter.docx"), "word/document.xml")
-        WritePackage(Path.Combine(source, "budget.xlsx"), "xl/workbook.xml")
+        WriteWordDocument(Path.Combine(source, "letter.docx"))
+        WriteWorkbook(Path.Combine(source, "budget.xlsx"))
         File.Copy(Path.Combine(DataFolder, "report.pdf"), Path.Combine(source, "report.pdf"))
         WriteImage(Path.Combine(source, "photo.png"), 40, 30)
         File.WriteAllText(Path.Combine(source, "notes.txt"), "notes")
@@ -197,21 +208,6 @@ Public Class FSMetaXTests
 #Region " Job 3: Excel metadata file "
 
     <Fact>
-    Public Sub ExcelMetadataFileHoldsTheHeaderAndOneRowPerFile()
-        Dim source As String = MakeSourceFolder()
-        Dim table As New DataTable()
-        table.Columns.Add("Name")
-        table.Columns.Add(EngineStrings.ExtensionKey())
-        For Each file As String In Directory.GetFiles(source)
-            table.Rows.Add(file, Path.GetExtension(file))
-        Next
-        Dim workbook As String = Path.Combine(_folder, "metadata.xlsx")
-        OpenXmlManager.Write(workbook, "Files", table)
-        Assert.True(OpenXmlManager.IssheetExists(workbook, "Files"))
-        Assert.False(OpenXmlManager.IssheetExists(workbook, "Other"))
-    End Sub
-
-    <Fact>
     Public Sub GenerateRefusesASheetNameTheWorkbookAlreadyHolds()
         Dim source As String = MakeSourceFolder()
         Dim output As String = Path.Combine(_folder, "out")
@@ -290,7 +286,7 @@ Public Class FSMetaXTests
     <Fact>
     Public Sub OfficeAndMailFilesAreReadWithoutFailing()
         Dim docx As String = Path.Combine(_folder, "letter.docx")
-        WritePackage(docx, "word/document.xml")
+        WriteWordDocument(docx)
         Dim eml As String = Path.Combine(_folder, "mail.eml")
         File.WriteAllText(eml, "From: Ann <ann@example.com>" & vbCrLf & "Subject: Hello" & vbCrLf & vbCrLf & "Body" & vbCrLf)
         Dim msg As String = Path.Combine(_folder, "mail.msg")

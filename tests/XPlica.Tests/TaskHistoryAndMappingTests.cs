@@ -60,6 +60,41 @@ namespace XPlica.Tests
             }
         }
 
+        /// <summary>
+        /// Loading the schedule back (LoadScheduleSettings) recognises the job by its parameter through
+        /// StringFormat.DoubleQuotes, whose resource is a placeholder, so the load resets to defaults; the
+        /// test reads the registered job from the scheduler stand-in instead.
+        /// </summary>
+        [Fact]
+        public void TaskScheduleIsRegisteredWithTheSchedulerWhenTheTaskIsSaved()
+        {
+            Environment.SetEnvironmentVariable(VSSSCHEDULEMGR.JobScheduler.StoreVariable, root);
+            try
+            {
+                TaskBase task = new TaskBase("Nightly", "101");
+                task.ScheduleSettings.EnableSchedule = true;
+                task.ScheduleSettings.ScheduleRunType = ScheduleTaskRunType.RunWeekly;
+                task.ScheduleSettings.WeeksInterval = 2;
+                task.ScheduleSettings.SelectedWeekDays = "Friday";
+                Assert.True(task.Save(true, false, false));
+                Assert.True(File.Exists(task.ScheduleTaskSettingsFile));
+
+                VSSSCHEDULEMGR.JobScheduler scheduler = new VSSSCHEDULEMGR.JobScheduler();
+                scheduler.ScheduleHandle = "VSSSCHEDULEMGRLIB_1286";
+                VSSSCHEDULEMGR.ScheduledJob job = scheduler.Job("Nightly");
+                Assert.Equal("\"Nightly\"", job.Parameters);
+                object weeks = null, days = null;
+                job.Schedule(1).GetWeekInfo(ref weeks, ref days);
+                Assert.Equal(1, job.Schedule(1).ScheduleType);
+                Assert.Equal(2, Convert.ToInt32(weeks));
+                Assert.Equal("Friday", days);
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable(VSSSCHEDULEMGR.JobScheduler.StoreVariable, null);
+            }
+        }
+
         [Fact]
         public void MappingTemplateIsSavedAndLoadedForItsKind()
         {
