@@ -1,0 +1,93 @@
+Imports Microsoft.SharePoint.Client
+Imports Microsoft.SharePoint.Client.StandIn
+Imports Pelvera.DocKIT.AllList.Updating.Model
+Imports Pelvera.SharePoint.Remoting.RequestManagement
+Imports Pelvera.Windows.Application.Logging
+
+' The tests of this assembly share the program's module state, the data root and the error log.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The runner program (002) running a saved list-updater task behind its licence check: Startup loads the
+''' task's settings and opens MigrationProgressForm, whose list runner (UpdateRunner) updates the items of a
+''' list on the SharePoint stand-in from the task's CSV file.
+''' </summary>
+Public Class ListUpdaterRunTests
+    Implements IDisposable
+
+    Private Const SiteUrl As String = "http://127.0.0.1/sites/runner"
+    Private Const TaskName As String = "UpdateContacts"
+    Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "runner-tests-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(_root)
+        Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Path.Combine(_root, "store"))
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(_root, "data"))
+        Dim writer As IErrorLogWriter = ErrorLog.CreateErrorLogWriter(LogFileType.Text)
+        writer.ErrorLogPath = Path.Combine(_root, "log")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+        Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Nothing)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
+        Try
+            Directory.Delete(_root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    Private Shared Function StatusOf(ByVal id As Integer) As String
+        Using context As New ClientContext(SiteUrl)
+            Dim item As ListItem = context.Web.Lists.GetByTitle("Contacts").GetItemById(id)
+            context.Load(item)
+            context.ExecuteQuery()
+            Return CStr(item("Status"))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ProgressFormRunsASavedListUpdaterTask()
+        Dim web = SiteStore.EnsureWeb(SiteUrl, "Runner", "TEST\admin")
+        SiteStore.CreateList(web, "Contacts", 100)
+        Using context As New ClientContext(SiteUrl)
+            Dim list As List = context.Web.Lists.GetByTitle("Contacts")
+            list.Fields.AddFieldAsXml("<Field Type=""Text"" DisplayName=""Status"" Name=""Status"" />", True, AddFieldOptions.DefaultValue)
+            For Each title As String In New String() {"Alpha", "Beta"}
+                Dim item As ListItem = list.AddItem(New ListItemCreationInformation())
+                item("Title") = title
+                item("Status") = "Open"
+                item.Update()
+            Next
+            context.ExecuteQuery()
+        End Using
+        Dim batchFile As String = Path.Combine(_root, "batch.csv")
+        IO.File.WriteAllText(batchFile, "CSV_ID,Status" & vbCrLf & "2,Closed" & vbCrLf & "1,Done" & vbCrLf)
+        ' ListManagement.AllListUpdatingBatchMode: VB sees the class twice, under both casings of its namespace.
+        Dim task As TaskSettings = TaskSettings.CreateInstance("", "AllListUpdatingBatchMode")
+        task.TaskName = TaskName
+        task.DestinationSite.URL = SiteUrl
+        task.DestinationSite.TargetLibraryUrl = "Lists/Contacts"
+        task.BatchOptions.BatchFileName = batchFile
+        task.Lookup.MetadataFile = batchFile
+        task.Metadata.ItemAction = ItemActionOptions.Update
+        Assert.True(task.Save(True))
+
+        ' What Startup.Main does once its licence check has passed and the user is signed in.
+        App.Text.Startup._taskName = TaskName
+        App.Text.Startup.LoadTaskSettings()
+        Assert.Equal(SiteUrl, App.Text.Startup._siteUrl)
+        App.Text.Startup._userName = "TEST\alice"
+        App.Text.Startup._credentials = Nothing
+        App.Text.Startup._startTime = Date.Now
+        App.Text.Startup._logFolder = Path.Combine(_root, "run")
+        System.Windows.Forms.Application.Run(New App.Text.MigrationProgressForm())
+
+        Assert.Equal("Done", StatusOf(1))
+        Assert.Equal("Closed", StatusOf(2))
+        Dim history As New DataSet()
+        history.ReadXml(Directory.GetFiles(App.Text.Startup._logFolder)(0))
+        Assert.Equal(App.Text.StringTable.CompletedText(), history.Tables(0).Rows(0)("Remarks"))
+    End Sub
+
+End Class
