@@ -15,8 +15,9 @@ namespace SharePointCore.Tests
     /// <summary>
     /// Job 2 through the item model (SPItemCache): a library row read over lists.asmx becomes an
     /// item whose SOAP handler gives the document's name, address, id and metadata; over REST, an
-    /// item entry becomes an item whose handler gives a field value, the file's versions and
-    /// stream, and a list item's attachments.
+    /// item entry becomes an item whose handler gives a field value, its author (resolved through
+    /// the site's user information list), the file's versions and stream, and a list item's
+    /// attachments.
     /// </summary>
     [Collection("StandIn")]
     public class ItemModelTests
@@ -74,6 +75,9 @@ namespace SharePointCore.Tests
                 SPItemCache document = await FirstItemAsync(context, library);
 
                 Assert.Equal("Quarterly report", document.Title);
+                SPPrincipalCache author = await document.Author;
+                Assert.NotNull(author);
+                Assert.Equal("TEST\\alice", author.LoginName);
                 Assert.Equal("report.txt", await document.Name);
                 Assert.Equal("/sites/test/Shared Documents/report.txt", await document.ServerRelativeUrl);
                 Assert.Equal(23L, await document.Size);

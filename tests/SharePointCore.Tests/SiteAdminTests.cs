@@ -42,10 +42,12 @@ namespace SharePointCore.Tests
             using (var context = new SPClaimsContext(new Uri(site.WebUrl), new HttpClientHandler { Credentials = site.Credentials, PreAuthenticate = true }))
             {
                 await context.MountAsync();
-                // The mount's REST reads (site properties, current user) go through the hidden string
-                // table (SR placeholders), so the mount stops before it sets Site and LoginName. The site
-                // cache is made as the mount makes it, and the login is the account signed in.
-                var siteCache = new SPSiteCache(context);
+                // The mount mounts the web and makes the site cache; its later REST reads (site
+                // properties, current user) take their addresses from string tables whose texts are
+                // not in the first commit (placeholders), so the mount stops before it sets
+                // LoginName. The login is the account signed in.
+                SPSiteCache siteCache = context.Site;
+                Assert.NotNull(siteCache);
                 typeof(SPClaimsContext).GetProperty("LoginName").SetValue(context, site.Credentials.UserName);
 
                 Assert.True(siteCache.GrantSiteAdminAccess(teamUrl, out string error), error);

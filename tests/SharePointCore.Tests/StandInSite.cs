@@ -12,7 +12,7 @@ namespace SharePointCore.Tests
 {
     /// <summary>
     /// Runs the SharePoint stand-in server on 127.0.0.1 over a fresh store with one site
-    /// (/sites/test), a document library with a file, an earlier version of it and a list item with an attachment.
+    /// (/sites/test), a document library with a file (by alice), an earlier version of it and a list item with an attachment.
     /// </summary>
     public sealed class StandInSite : IDisposable
     {
@@ -39,6 +39,8 @@ namespace SharePointCore.Tests
             var library = SiteStore.CreateList(web, "Documents", 101, "Shared Documents");
             var file = library.NewItem(0, "/sites/test/Shared Documents/report.txt");
             ((JObject)file["Values"])["Title"] = "Quarterly report";
+            JObject alice = web.Site.EnsureUser("TEST\\alice", null, null);
+            ((JObject)file["Values"])["Author"] = new JObject { ["LookupId"] = alice["Id"], ["LookupValue"] = alice["Title"] };
             ((JArray)file["Versions"]).Add(new JObject { ["Label"] = "1.0", ["Created"] = DateTime.UtcNow.ToString("o"), ["Size"] = 5, ["Values"] = new JObject() });
             library.Save();
             string filePath = library.DiskPath("/sites/test/Shared Documents/report.txt");

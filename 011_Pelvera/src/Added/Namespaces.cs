@@ -15,3 +15,5 @@ namespace Pelvera.SharePoint.Core.RestManagement { }
 namespace Pelvera.SharePoint.Core.SoapManagement { }
 namespace Pelvera.SharePoint.Core.GraphService { }
 namespace Pelvera.SharePoint.Core.Interfaces { }
+// Windows Identity Foundation's WS-Trust classes, which the framework (System.IdentityModel) now holds.
+namespace Microsoft.IdentityModel.Protocols.WSTrust { }
