@@ -11,7 +11,7 @@ namespace ExcelExport
     /// Holds one OpenXml spreadsheet package for the file path. Call Create or Open before using
     /// WorkbookPart, and call Save2 to flush and release the file.
     /// </summary>
-    public class SpreadsheetWriter2
+    public partial class SpreadsheetWriter2
     {
         string filePath;
         SpreadsheetDocument xlPackage;

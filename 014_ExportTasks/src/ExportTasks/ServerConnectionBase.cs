@@ -8,7 +8,7 @@ namespace ExportTasks
 	/// Holds the site, list and sign-in details that derived connections use to reach the server;
 	/// set once at construction.
 	/// </summary>
-	public abstract class ServerConnectionBase
+	public abstract partial class ServerConnectionBase
 	{
 		internal ServerConnectionBase(string siteUrl, string listName, string userName, ICredentials credentials, SPAuthenticationMode authenticationMode)
 		{

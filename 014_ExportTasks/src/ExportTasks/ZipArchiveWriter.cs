@@ -220,7 +220,7 @@ namespace ExportTasks
                         // The source file is deleted as soon as it has been added, so temp space
                         // is freed file by file. If adding fails, the delete is skipped and the
                         // file stays until DeleteTempFolder runs.
-                        LongPathFile.Delete(filePath, out cwi);
+                        LongPathFile.DeleteFile(filePath, out cwi);
                         // The size is read from the file on disk. Data ZipArchive has not yet
                         // flushed is not counted, so the split can come later than the limit.
                         FileInfo fileInfo = new FileInfo(zipFilePath);
@@ -337,7 +337,7 @@ namespace ExportTasks
         {
             // The folder and everything still inside it, including files that failed to pack, are
             // removed.
-            LongPathFile2.Delete(tempFolderPath, true);
+            LongPathFile2.DirectoryDelete(tempFolderPath, true);
         }
 
         /// <summary>

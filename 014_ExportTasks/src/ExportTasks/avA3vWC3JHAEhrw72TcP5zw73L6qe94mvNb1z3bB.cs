@@ -8,7 +8,7 @@ using System.Threading.Tasks;
 using System.Web;
 using System.Xml;
 using Pelvera.SPListX.Exporting.Model;
-using Pelvera.SPListX.Exporting.Model.MetadataOptions;
+using static Pelvera.SPListX.Exporting.Model.MetadataOptions;
 using App.Resources;
 using Diagnostics2;
 namespace ExportTasks

@@ -13,6 +13,7 @@ using Diagnostics2;
 using ExportTasks;
 using Pelvera.SharePoint.Core;
 using Pelvera.SPListX.HyperExport.Permissions;
+using SPBasePermissions = Pelvera.SPListX.Exporting.ProcessManagement.SPBasePermissions;
 
 namespace PermissionExport
 {

@@ -51,7 +51,7 @@ namespace PermissionExport
 			return text;
 		}
 
-		internal override async Task<Dictionary<string, Dictionary<string, string>>> GetValueMapAsync()
+		internal override async Task<Dictionary<string, Dictionary<string, string>>> GetPermissionsAsync()
 		{
 			return await Task.FromResult(new Dictionary<string, Dictionary<string, string>>());
 		}

@@ -8,6 +8,7 @@ using Microsoft.SharePoint.Client;
 using Pelvera.SPListX.HyperExport.Permissions;
 using Group = Pelvera.SPListX.HyperExport.Permissions.Group;
 using Member = Pelvera.SPListX.HyperExport.Permissions.Member;
+using ExportContext = ExportApi.ExportContext;
 
 namespace PermissionExport
 {

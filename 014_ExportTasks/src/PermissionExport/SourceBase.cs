@@ -14,7 +14,7 @@ namespace PermissionExport
     {
         protected readonly string SourceName;
 
-        internal abstract Task<Dictionary<string, Dictionary<string, string>>> PopulateContentTypeMappings();
+        internal abstract Task<Dictionary<string, Dictionary<string, string>>> GetPermissionsAsync();
 
         internal SourceBase(string sourceName)
         {

@@ -1,0 +1,16 @@
+// Value converters of the export engine (namespace Converters, missing from the first commit), written from their
+// callers in 014; members are added as the files that call them come into the build.
+namespace Converters
+{
+    internal static class __n80dd726806ceb6238feabd1c
+    {
+        /// <summary>A CSV cell: the same quoting as the action logs (FormatHelper.StringMatcher).</summary>
+        internal static string __nfeb47176d90926c05dadeb5c(string value) => FormatHelper.StringMatcher.Escape(value);
+    }
+
+    internal static class LinkEncoder
+    {
+        /// <summary>A link as a text argument of a spreadsheet formula: quotes doubled.</summary>
+        internal static string Encode(string link) => (link ?? string.Empty).Replace("\"", "\"\"");
+    }
+}

@@ -1,0 +1,109 @@
+// The metadata file writer base iGdx4.ExportSession (missing from the first commit), written from its callers in
+// 014. The CSV, XML and spreadsheet writers each override the create, append, header and close steps under the
+// names of their own version (CreateFile/BeginDocument/BeginWorkbook, ...); the callers call the steps under the
+// names of theirs (Create/xSuCzZ, OpenForAppend/__nd565..., Initialize/__n3490..., WriteColumnHeaders/__n90dd...,
+// CloseWriter/__n2372...). Each step here runs every writer-side name, of which a writer overrides one.
+// ItemExporter6 calls the same class FileMetadataWriter (its workbook MetadataStream = SpreadsheetWriter2).
+using System.Collections.Generic;
+using System.Threading.Tasks;
+using ExcelExport;
+using Pelvera.SPListX.Exporting.Model;
+
+namespace iGdx4
+{
+    internal abstract class ExportSession
+    {
+        /// <summary>The list's name: the XML root element.</summary>
+        internal readonly string lm;
+
+        /// <summary>The file being written.</summary>
+        internal readonly string lo;
+
+        /// <summary>The file extension of this format.</summary>
+        internal readonly string cpy;
+
+        protected readonly ExportApi.ExportOptions List;
+
+        protected ExportSession(string name, string path, string extension, ExportApi.ExportOptions list)
+        {
+            lm = name;
+            lo = path;
+            cpy = extension;
+            List = list;
+        }
+
+        internal string cpx => lo;
+
+        internal string FilePath => lo;
+
+        internal string Extension => cpy;
+
+        /// <summary>The list's columns, for the writers that type their cells.</summary>
+        protected IList<ExportApi.ExportContext2> ColumnTypes => List?.GetFields();
+
+        /// <summary>The writer for the metadata format: CSV, XML, else a spreadsheet in the given workbook.</summary>
+        internal static ExportSession Open(string path, MetadataOptions.MetadataFileType format, SpreadsheetWriter2 workbook, string name, ExportApi.ExportOptions list)
+        {
+            switch (format)
+            {
+                case MetadataOptions.MetadataFileType.CSV:
+                    return new CsvFileExportWriter(name, path, list);
+                case MetadataOptions.MetadataFileType.XML:
+                    return new XmlExportWriter(name, path, list);
+                default:
+                    return new SpreadsheetWriter(name, path, workbook, list);
+            }
+        }
+
+        internal static ExportSession lq(string path, MetadataOptions.MetadataFileType format, SpreadsheetWriter2 workbook, string name, ExportApi.ExportOptions list) => Open(path, format, workbook, name, list);
+
+        internal void Create()
+        {
+            CreateFile();
+            BeginDocument();
+            BeginWorkbook();
+        }
+
+        internal void xSuCzZ() => Create();
+
+        /// <summary>Reopens the copied file to add rows; the spreadsheet writer does it in EndWorkbook.</summary>
+        internal virtual void OpenForAppend() => EndWorkbook();
+
+        internal void __nd56588bb5b20796472cad59c() => OpenForAppend();
+
+        internal void Initialize() => BeginSheet();
+
+        internal void __n3490c1a347ba8d77934dddb4() => Initialize();
+
+        internal void WriteColumnHeaders(List<string> columns)
+        {
+            WriteHeader(columns);
+            SetColumnNames(columns);
+        }
+
+        internal void __n90dd891502a5d92ad12ab0c9(List<string> columns) => WriteColumnHeaders(columns);
+
+        internal abstract void WriteRows(Dictionary<string, Dictionary<string, string>> rows, List<string> columns);
+
+        internal virtual void CloseWriter()
+        {
+            CloseFile();
+            EndDocument();
+        }
+
+        internal void __n2372af2a9ce85e1406a08986() => CloseWriter();
+
+        /// <summary>The writers write through at once; nothing is held back.</summary>
+        internal Task FlushAsync() => Task.CompletedTask;
+
+        internal virtual void CreateFile() { }
+        internal virtual void BeginDocument() { }
+        internal virtual void BeginWorkbook() { }
+        internal virtual void EndWorkbook() { }
+        internal virtual void BeginSheet() { }
+        internal virtual void WriteHeader(List<string> columns) { }
+        internal virtual void SetColumnNames(List<string> columns) { }
+        internal virtual void CloseFile() { }
+        internal virtual void EndDocument() { }
+    }
+}
