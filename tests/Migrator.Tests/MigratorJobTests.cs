@@ -1,6 +1,7 @@
 using System;
 using System.Data;
 using System.IO;
+using System.Linq;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Usage;
@@ -147,6 +148,50 @@ namespace Migrator.Tests
             Assert.True(Directory.Exists(logFolder));
             Assert.StartsWith("\"" + ResourceStrings.azz() + "\"", File.ReadAllLines(logFolder + ResourceStrings.azy())[0]);
             Assert.True(File.Exists(logFolder + ResourceStrings.bal()));
+        }
+
+        // Job 6: a re-import takes from the run's processed-items log only the items with files left over, and its
+        // re-import file keeps only the items still included.
+        [Fact]
+        public void ReimportTakesOnlyTheItemsWithFilesLeftOver()
+        {
+            string log = Path.Combine(folder, "processed.xml");
+            File.WriteAllText(log, "<Items>" +
+                ProcessedItem("1", "http://src/Docs/a.docx", "http://dst/Docs/a.docx", "3", failedInCM: "1", doneInCM: "2") +
+                ProcessedItem("2", "http://src/Docs/b.docx", "http://dst/Docs/b.docx", "2", failedInCM: "0", doneInCM: "2") +
+                "</Items>");
+            TaskSettings settings = new TaskSettings();
+            settings.TaskType = br.td();
+            settings.ReimportItemsFileName = log;
+
+            ItemsToReimport items = settings.ReimportItems;
+
+            DataRow failed = Assert.Single(items.ContentTable.Rows.Cast<DataRow>());
+            Assert.Equal("http://src/Docs/a.docx", failed[XPlicaList.SourcePathColumnName]);
+            Assert.Equal("0/0/1", failed[XPlicaList.FailedFilesColumnName]);
+
+            items.FileName = Path.Combine(folder, "ItemsToReimport.csv");
+            items.Save();
+            Assert.Equal(2, File.ReadAllLines(items.FileName).Length);
+
+            items.Update(false, "1", "http://dst/Docs/a.docx", "http://src/Docs/a.docx");
+            items.Save();
+            Assert.Single(File.ReadAllLines(items.FileName));
+        }
+
+        private static string ProcessedItem(string index, string source, string destination, string files, string failedInCM, string doneInCM)
+        {
+            return "<" + XPlicaList.DistributionRowElementName +
+                " " + XPlicaList.DestinationIndexColumnName + "='" + index + "'" +
+                " " + XPlicaList.SourceURLBeforeDMM + "='" + source + "'" +
+                " " + XPlicaList.TargetURLAfterDMM + "='" + destination + "'" +
+                " " + XPlicaList.SourceFilesCount + "='" + files + "' " + XPlicaList.SourcePumFilesCount + "='0' " + XPlicaList.SourceDmmFilesCount + "='0'" +
+                " " + XPlicaList.SequencialCountOfFilesWithUniqueNames_CM + "='" + failedInCM + "'" +
+                " " + XPlicaList.SequencialCountOfFilesWithUniqueNames_Pum + "='' " + XPlicaList.SequencialCountOfFilesWithUniqueNames_DMM + "=''" +
+                " " + XPlicaList.TrailingCountOfFilesWithUniqueNames_CM + "='' " + XPlicaList.TrailingCountOfFilesWithUniqueNames_Pum + "=''" +
+                " " + XPlicaList.TrailingCountOfFilesWithUniqueNames_DMM + "=''" +
+                " " + XPlicaList.UpToVersion10Files_CM + "='" + doneInCM + "' " + XPlicaList.UpToVersion10Files_Pum + "=''" +
+                " " + XPlicaList.UpToVersion10Files_DMM + "='' " + XPlicaList.SourceNumberOfVersions + "='1.0'/>";
         }
 
         // Job 4: the CSV lookup file gives the metadata of each file-system path that is imported.
