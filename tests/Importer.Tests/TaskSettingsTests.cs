@@ -51,6 +51,11 @@ namespace Importer.Tests
             settings.IncrementalMigrationDetails.PerformIncrementalMigration = true;
             settings.IncrementalMigrationDetails.ChangedType = IncrementalMigrationDetails.ChangedTypes.LastNDays;
             settings.IncrementalMigrationDetails.NDays = "10";
+            // The file and folder rules and the content types the runner reads are kept apart.
+            settings.Rule.FileRuleQuery = "Extension = 'pdf'";
+            settings.FolderRule.FolderRuleQuery = "Level < 3";
+            settings.DocumentContentType.Source = "Report";
+            settings.FolderContentType.Source = "Project folder";
             Assert.True(settings.Save(true));
 
             var read = new TaskSettings("Import1", TaskTypes.SharepointOnlineImport, _folder);
@@ -62,6 +67,10 @@ namespace Importer.Tests
             Assert.True(read.IncrementalMigrationDetails.PerformIncrementalMigration);
             Assert.Equal(IncrementalMigrationDetails.ChangedTypes.LastNDays, read.IncrementalMigrationDetails.ChangedType);
             Assert.Equal("10", read.IncrementalMigrationDetails.NDays);
+            Assert.Equal("Extension = 'pdf'", read.Rule.FileRuleQuery);
+            Assert.Equal("Level < 3", read.FolderRule.FolderRuleQuery);
+            Assert.Equal("Report", read.DocumentContentType.Source);
+            Assert.Equal("Project folder", read.FolderContentType.Source);
         }
 
         [Fact]

@@ -26,7 +26,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     /// <summary>
     /// Provides the methods to initialize the taks settings and get the task statistics.
     /// </summary>
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DMS.ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
     {
         #region Private Functions
         /// <summary>

@@ -21,7 +21,7 @@ using Pelvera.DMS.Migration.Office365Folder;
 using Pelvera.DMS.Migration.SharePoint;
 using Pelvera.DMS.Migration.SharePoint.CSOM;
 using Pelvera.Dockit.Importing.Model;
-using Pelvera.Dockit.Importing.Model.FileOptions;
+using static Pelvera.Dockit.Importing.Model.FileOptions;
 using Pelvera.Dockit.Importing.Model.IO;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.Windows.Application;

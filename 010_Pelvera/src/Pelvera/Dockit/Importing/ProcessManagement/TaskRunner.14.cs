@@ -34,8 +34,6 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         private bool _createTopLevelFolder = true;
         private FolderTraversalOption _folderOption = FolderTraversalOption.TopFolderOnly;
         private int _inputErrors = 0;
-        private string _entryPath = string.Empty;
-        private string _folderImportConditionQuery;
 
         /// <summary>
         /// Decides whether metadata preparation may go ahead for one folder. Only an invalid folder

@@ -25,7 +25,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     /// <summary>
     /// Represents a task runner for Dockit Import.
     /// </summary>
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DMS.ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
     {
         /// <summary>
         /// To manage activities of import process

@@ -39,7 +39,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     /// <summary>
     /// Instances of this class can be used to run a migration job.
     /// </summary>
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DMS.ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
     {
         private void ImportProcess(SourceItemDetails details, bool isGivenLevel, bool doesContainerCreated)
         {
@@ -115,13 +115,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         //Check whether given source path is system file
                         if (VIO.File.IsSystemFile(sourcePath))
                         {
-                            ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, entryIndex, sourcePath, AST.SystemFile);
+                            ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, entryIndex, sourcePath, AST.SystemFile);
                             return;
                         }
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FileSystemObjectInformationFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FileSystemObjectInformationFailed, sourcePath, ex.Message);
                     }
                     #endregion
                     // The trial limit is checked only after the system file check, so system files
@@ -130,7 +130,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     if (!CanProceed)
                     {
                         _IsEvaluationExpired = !EvalRestrictor.CanAllowFileImport;
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.ProceedFailed, ex.TaskProceedExistsErrorMessage, entryIndex);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.ProceedFailed, ex.TaskProceedExistsErrorMessage, entryIndex);
                         return;
                     }
 
@@ -169,7 +169,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                     catch (System.Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.UploadNameFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.UploadNameFailed, sourcePath, ex.Message);
                     }
                     #endregion
 
@@ -250,7 +250,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.CreatingFolderLevelFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.CreatingFolderLevelFailed, sourcePath, ex.Message);
                     }
                     #endregion
 
@@ -258,12 +258,12 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     try
                     {
                         itemUrl = relativePath + VIO.Path.Separator2 + uploadFileName;
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.NewDocumentRperesentativePath, itemUrl);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.NewDocumentRperesentativePath, itemUrl);
                         // The URL is logged before and after de-duplication so a renamed upload
                         // can be traced back to its first intended path.
                         uploadFileName = GetValidName(false, uploadFileName, itemUrl, relativePath);
                         itemUrl = relativePath + VIO.Path.Separator2 + uploadFileName;
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.NewDocumentNameDuplicated, itemUrl);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.NewDocumentNameDuplicated, itemUrl);
                         // When the container was created during this run (doesContainerCreated),
                         // lookups for an existing item are turned off. This is because nothing can
                         // already exist inside a new container.
@@ -284,7 +284,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.DocumentFullUrlCreationFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.DocumentFullUrlCreationFailed, sourcePath, ex.Message);
                     }
                     #endregion
 
@@ -304,7 +304,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             isForContentType = true;
                         }
 
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.ItemProcessLogSource, AST.BeforeItemProcess, System.DateTime.Now.ToString(AST.LongDateTimeFormat));
+                        ActiveErrorLogWriter.WriteToLog(AST.ItemProcessLogSource, AST.BeforeItemProcess, System.DateTime.Now.ToString(AST.LongDateTimeFormat));
 
                         // When metadata, content types, import rules or incremental migration are
                         // in play, the file is uploaded only if preparation allows it. A refusal
@@ -316,11 +316,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         {
                             FileProcess(itemDetails);
                         }
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.ItemProcessLogSource, AST.AfterItemProcess, System.DateTime.Now.ToString(AST.LongDateTimeFormat));
+                        ActiveErrorLogWriter.WriteToLog(AST.ItemProcessLogSource, AST.AfterItemProcess, System.DateTime.Now.ToString(AST.LongDateTimeFormat));
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FileImportFromEFSToSPOFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FileImportFromEFSToSPOFailed, sourcePath, ex.Message);
                     }
                     finally
                     {
@@ -331,7 +331,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             if (_isSetUploadLimit)
                                 _x64updater.SetMaximumFileUploadLimit(_actualUploadLimit);
                         }
-                        catch (Exception ex) { ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SetUploadLimitFailed, sourcePath, ex.Message); }
+                        catch (Exception ex) { ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SetUploadLimitFailed, sourcePath, ex.Message); }
                     }
                     #endregion
 
@@ -358,7 +358,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.CaptureDocumentSetVersionFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.CaptureDocumentSetVersionFailed, sourcePath, ex.Message);
                     }
                     #endregion
                 }
@@ -374,7 +374,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                     if (!CanProceed)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FolderProceedFailed, ex.TaskProceedExistsErrorMessage, entryIndex);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FolderProceedFailed, ex.TaskProceedExistsErrorMessage, entryIndex);
                         return;
                     }
                     if (canAllowMetadataUpdate)
@@ -397,13 +397,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             {
                                 IncrementFolderIgnored(entryIndex, _list.Name, sourcePath, "", "");
                             }
-                            ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, entryIndex, sourcePath, AST.SystemFolder);
+                            ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, entryIndex, sourcePath, AST.SystemFolder);
                             return;
                         }
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.DirectoryInformationFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.DirectoryInformationFailed, sourcePath, ex.Message);
                     }
                     #endregion
 
@@ -428,7 +428,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.UploadFolderNameFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.UploadFolderNameFailed, sourcePath, ex.Message);
                     }
                     #endregion
 
@@ -498,7 +498,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.CreatingFolderLevelFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.CreatingFolderLevelFailed, sourcePath, ex.Message);
                     }
                     #endregion
 
@@ -514,7 +514,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.UploadFullNameFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.UploadFullNameFailed, sourcePath, ex.Message);
                     }
                     #endregion
                     try
@@ -573,7 +573,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                             catch (Exception ex)
                             {
-                                ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FolderUploadFailed, sourcePath, ex.Message);
+                                ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FolderUploadFailed, sourcePath, ex.Message);
                             }
                             #endregion
 
@@ -611,11 +611,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         {
                                             long size = 0;
                                             files = VIO.File.GetFiles(sourcePath, System.IO.SearchOption.TopDirectoryOnly, true, out size).ToArray();
-                                            ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFileTraversalIncompleted, AST.EnableLongPath, sourcePath, ex.Message);
+                                            ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFileTraversalIncompleted, AST.EnableLongPath, sourcePath, ex.Message);
                                         }
                                         else
                                         {
-                                            ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFileTraversalIncompleted, sourcePath, ex.Message);
+                                            ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFileTraversalIncompleted, sourcePath, ex.Message);
                                         }
                                     }
                                     // With a top-level folder, children go inside it. Otherwise
@@ -684,7 +684,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         }
                                         catch (Exception ex)
                                         {
-                                            ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.ReImportFilesFailed, sourcePath, ex.Message);
+                                            ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.ReImportFilesFailed, sourcePath, ex.Message);
                                         }
                                     }
 
@@ -693,7 +693,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             }
                             catch (Exception ex)
                             {
-                                ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFileProcessFailed, sourcePath, ex.Message);
+                                ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFileProcessFailed, sourcePath, ex.Message);
                             }
                             #endregion
 
@@ -724,11 +724,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         if (ex is PathTooLongException || ex is SecurityException || ex is UnauthorizedAccessException)
                                         {
                                             directories = VIO.Directory.GetFolders(sourcePath, System.IO.SearchOption.TopDirectoryOnly, true).ToArray();
-                                            ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFolderTraversalIncompleted, AST.EnableLongPath, sourcePath, ex.Message);
+                                            ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFolderTraversalIncompleted, AST.EnableLongPath, sourcePath, ex.Message);
                                         }
                                         else
                                         {
-                                            ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFolderTraversalIncompleted, sourcePath, ex.Message);
+                                            ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFolderTraversalIncompleted, sourcePath, ex.Message);
                                         }
                                     }
                                     // Validation runs do not create real content types, so only
@@ -836,7 +836,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             }
                             catch (Exception ex)
                             {
-                                ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFolderProcessFailed, sourcePath, ex.Message);
+                                ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.SubFolderProcessFailed, sourcePath, ex.Message);
                             }
                             #endregion
 
@@ -857,7 +857,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             }
                             catch (Exception ex)
                             {
-                                ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.CaptureDocumentSetVersionFailed, sourcePath, ex.Message);
+                                ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.CaptureDocumentSetVersionFailed, sourcePath, ex.Message);
                             }
                             // These flags are reset after each folder so a sibling does not
                             // inherit the subfolder or overwrite state.
@@ -869,7 +869,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FolderImportFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.FolderImportFailed, sourcePath, ex.Message);
                     }
                 }
                 else if (string.IsNullOrEmpty(sourcePath.Trim()))
@@ -931,7 +931,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                     catch (Exception ex)
                     {
-                        ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.EmptySourceFolderCreationFailed, sourcePath, ex.Message);
+                        ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, AST.EmptySourceFolderCreationFailed, sourcePath, ex.Message);
                     }
                 }
                 else
@@ -963,7 +963,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 // Any error not caught by a step is logged here, and the method returns normally
                 // so the surrounding import keeps running.
-                ErrorLogWriter.ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, sourcePath, ex.Message);
+                ActiveErrorLogWriter.WriteToLog(AST.FileImportLogSource, AST.FileImportLogCategory, sourcePath, ex.Message);
             }
         }
     }

@@ -28,7 +28,7 @@ using Pelvera.Web.Domain.ListOperations;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
-	public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DMS.ITaskRunner , ICheckSumUpdater
+	public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
 	{
 		#region Private Methods
 		

@@ -132,7 +132,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 										if (!IsEnabled)
 										{
 											ErrorLog.ActiveErrorLogWriter.WriteToLog(ApplicationUtil.CallingApplicationName, MethodBase.GetCurrentMethod(), "Import Row ID:" + i + " ,ImportValue: is not enabled");
-											UpdateRunnerUI(InventoriesProcessed, index, Pelvera.Dockit.Importing.UIUpdateState.Calculation);
+											UpdateRunnerUI(InventoriesProcessed, index, UIUpdateState.Calculation);
 											index++;
 											continue;
 										}
@@ -439,7 +439,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 						{
 							ErrorLog.ActiveErrorLogWriter.WriteToLog(ApplicationUtil.CallingApplicationName, MethodBase.GetCurrentMethod(), "Error in retrieving file data for index:" + index + ", error:" + Ex.Message);
 						}
-						UpdateRunnerUI(InventoriesProcessed, index, Pelvera.Dockit.Importing.UIUpdateState.Calculation);
+						UpdateRunnerUI(InventoriesProcessed, index, UIUpdateState.Calculation);
 						index++;
 					}
 					// The workbook is closed only after a full pass. A stop request returns before
@@ -533,7 +533,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 										if (!IsEnabled)
 										{
 											ErrorLog.ActiveErrorLogWriter.WriteToLog(ApplicationUtil.CallingApplicationName, MethodBase.GetCurrentMethod(), "Import Row ID:" + index + " ,ImportValue: is not enabled");
-											UpdateRunnerUI(InventoriesProcessed, index, Pelvera.Dockit.Importing.UIUpdateState.Calculation);
+											UpdateRunnerUI(InventoriesProcessed, index, UIUpdateState.Calculation);
 											index++;
 											contentFileLoopIndex++;
 											continue;
@@ -868,7 +868,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 							// were passed over.
 							entryRow = null;
 						}
-						UpdateRunnerUI(InventoriesProcessed, index, Pelvera.Dockit.Importing.UIUpdateState.Calculation);
+						UpdateRunnerUI(InventoriesProcessed, index, UIUpdateState.Calculation);
 						index++;
 						contentFileLoopIndex++;
 					}

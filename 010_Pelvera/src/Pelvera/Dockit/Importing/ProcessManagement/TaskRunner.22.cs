@@ -12,7 +12,7 @@ using Pelvera.Dockit.Importing.Dispatchers;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.Dockit.Importing.Model.LogFile;
 using Pelvera.Dockit.Importing.Model.TaskBuilding;
-using Pelvera.Dockit.Importing.Model.TaskSettings;
+using static Pelvera.Dockit.Importing.Model.TaskSettings;
 using Pelvera.Dockit.Importing.Model.Transitional;
 using Pelvera.Dockit.Importing.Model.Transitional.Compression;
 using Pelvera.Dockit.Importing.Model.Transitional.Data;
@@ -42,7 +42,7 @@ using Pelvera.SharePoint.Remoting.OOB;
 using Pelvera.XPlica.Exporting.SOM;
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DMS.ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
     {
         /// <summary>
         /// Imports one source folder as a folder or document set and returns whether it ended in

@@ -20,7 +20,7 @@ using Pelvera.DMS;
 using Pelvera.DMS.Controls;
 using Pelvera.DMS.DocumentSets;
 using Pelvera.DMS.Diagnostics;
-using Pelvera.Dockit.Importing.Model.FileOptions;
+using static Pelvera.Dockit.Importing.Model.FileOptions;
 using Pelvera.Dockit.Importing.Properties;
 using Pelvera.Dockit.Importing.ProcessManagement.v10CustomSetSourceTasks;
 

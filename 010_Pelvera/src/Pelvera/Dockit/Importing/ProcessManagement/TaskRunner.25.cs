@@ -16,7 +16,7 @@ using Pelvera.SharePoint.Remoting;
 using Pelvera.Dockit.Importing.Configuration;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.Dockit.Importing.Errors;
-using Pelvera.Dockit.Importing.Resources;
+using static Pelvera.Dockit.Importing.Resources;
 using Pelvera.Dockit.Importing.InteractionManager;
 using Pelvera.XPlica.Exporting.OpenXml;
 using Pelvera.XPlica.Exporting.ProcessCore;

@@ -27,7 +27,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     /// <seealso cref="Pelvera.DMS.IMoveFile" />
     /// <seealso cref="Pelvera.DMS.ITaskRunner" />
     /// <seealso cref="Pelvera.DMS.ICheckSumUpdater" />
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DMS.ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
     {
         /// <summary>
         /// Creates the move task activity persistance.

@@ -19,7 +19,7 @@ using System.Web.UI;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DMS.ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
     {
         /// <summary>
         /// Handles the list items found under the destination folder during a file pass. It applies

@@ -19,8 +19,8 @@ using Pelvera.SharePoint.Remoting;
 using Pelvera.XPlica.Exporting;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using Pelvera.XPlica.Exporting.SOM;
-using Pelvera.Dockit.Importing.Model.FileOptions;
-using Pelvera.Dockit.Importing.Model.FolderOptions;
+using static Pelvera.Dockit.Importing.Model.FileOptions;
+using static Pelvera.Dockit.Importing.Model.FolderOptions;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
@@ -80,11 +80,6 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// Stores whether the new folder has been created
         /// </summary>
         bool _isNewFolderCreated;
-
-        /// <summary>
-        /// Stores whether the task has validated the user already
-        /// </summary>
-        bool _isTaskValidationRun;
 
         /// <summary>
         /// A flag denoting whether the evaluation of the license is expired
@@ -318,11 +313,6 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         Dictionary<string, int> _entryAcitivityRows;
 
         /// <summary>
-        /// Contains the XPlica ListDetails cached in User Context Level
-        /// </summary>
-        Dictionary<string, ListDetailsCache> _runnerListDetails;
-
-        /// <summary>
         ///A Reader that reads the activity log 
         /// </summary>
         OleDbDataReader _moveActivityReader;
@@ -373,16 +363,6 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         DataTable _fileMetadataRuleTable;
 
         /// <summary>
-        /// FolderMetadataRuleTable
-        /// </summary>
-        DataTable _folderMetadataRuleTable;
-
-        /// <summary>
-        /// Task Settings
-        /// </summary>
-        TaskSettings _taskSettings;
-
-        /// <summary>
         /// Data mapping settings
         /// </summary>
         MappingSettings _mappingSettings;
@@ -428,11 +408,6 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         TaskStatisticsManager _runnerListStatistics;
 
         /// <summary>
-        /// The provider 
-        /// </summary>
-        StsProvider _provider;
-
-        /// <summary>
         /// NTFS Mapping
         /// </summary>
         NTFSMappingOptions _ntfsMappingOption;
@@ -458,19 +433,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         ExistingFolderSettingsOption _folderOverwriteOption;
 
         /// <summary>
-        /// The metadata updater 
-        /// </summary>
-        SPMetadataRemoteUpdater _x64updater;
-
-        /// <summary>
         /// the document parser to parse the document including the common metadata and word count
         /// </summary>
         OpenXmlManager _openXmlManager;
-
-        /// <summary>
-        /// Determines whether to create the top level folder
-        /// </summary>
-        bool _createTopLevelFolder;
 
         bool _applyImportConditionForFolders;
 
@@ -499,8 +464,6 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// </summary>
         double _processedUsers;
 
-        FolderTraversalOption _folderOption;
-
         #endregion
 
         #region Variables used for statistics generation in UI
@@ -525,10 +488,6 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// Count of overall errors that has occured
         /// </summary>
         int _overallErrors;
-        /// <summary>
-        /// Error occured during the processing of Item from the source
-        /// </summary>
-        int _inputErrors;
         /// <summary>
         /// Count of files that is ignored during migration, like the existing file that will not be overwritten
         /// </summary>

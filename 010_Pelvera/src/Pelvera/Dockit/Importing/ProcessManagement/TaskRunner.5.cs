@@ -30,7 +30,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     /// Represents the TaskRunner entity
     /// </summary>
     /// <remarks>TaskRunner provides members to process Task specified task settings</remarks>
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DMS.ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
     {
         #region Private Methods
 

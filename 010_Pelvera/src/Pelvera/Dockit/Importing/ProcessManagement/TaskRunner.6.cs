@@ -14,7 +14,7 @@ using Pelvera.DMS;
 using Pelvera.DMS.Controls;
 using Pelvera.Dockit.Importing.Migration;
 using Pelvera.Dockit.Importing.Model;
-using Pelvera.Dockit.Importing.Model.FileOptions;
+using static Pelvera.Dockit.Importing.Model.FileOptions;
 using Pelvera.Dockit.Importing.Model.IO;
 using Pelvera.Dockit.Importing.Properties;
 using Pelvera.Dockit.Importing.Remote;

@@ -9,7 +9,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     using Pelvera.DMS.Server;
     using Pelvera.DMS.Controls;
     using Pelvera.Dockit.Importing.Model.Enum;
-    using Pelvera.Dockit.Importing.Model.FileOptions;
+    using static Pelvera.Dockit.Importing.Model.FileOptions;
     using Pelvera.SharePoint.Remoting;
     using Pelvera.Windows.Application;
     using Pelvera.Windows.Application.Logging;

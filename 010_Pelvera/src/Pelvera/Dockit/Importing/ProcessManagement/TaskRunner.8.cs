@@ -7,13 +7,13 @@ using System.Security.AccessControl;
 using Pelvera.DMS;
 using Pelvera.DMS.Controls;
 using Pelvera.Dockit.Importing.Model;
-using Pelvera.Dockit.Importing.Model.FileOptions;
+using static Pelvera.Dockit.Importing.Model.FileOptions;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Logging;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DMS.ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
     {
         #region Methods
 

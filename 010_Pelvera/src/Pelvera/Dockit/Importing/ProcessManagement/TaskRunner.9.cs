@@ -12,7 +12,7 @@ using Pelvera.Controls.Logging;
 using Pelvera.Dockit.Importing.SharePointManagement;
 using Pelvera.Dockit.Importing.Migration;
 using Pelvera.Dockit.Importing.Model;
-using Pelvera.Dockit.Importing.Model.FileOptions;
+using static Pelvera.Dockit.Importing.Model.FileOptions;
 using Pelvera.Dockit.Importing.Model.Migration;
 using Pelvera.Dockit.Importing.Model.Refresh;
 using Pelvera.Dockit.Importing.Model.Transformation;

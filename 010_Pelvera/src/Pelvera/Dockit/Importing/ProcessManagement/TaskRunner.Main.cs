@@ -3,8 +3,8 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Threading;
 using Pelvera.DMS;
-using Pelvera.Dockit.Importing.Model.FileOptions;
-using Pelvera.Dockit.Importing.Model.FolderOptions;
+using static Pelvera.Dockit.Importing.Model.FileOptions;
+using static Pelvera.Dockit.Importing.Model.FolderOptions;
 using System.IO;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement

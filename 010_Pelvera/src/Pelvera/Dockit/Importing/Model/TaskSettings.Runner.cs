@@ -1,0 +1,69 @@
+namespace Pelvera.Dockit.Importing.Model
+{
+    /// <summary>
+    /// What the runner (TaskRunner) and the wizard's rule and column-mapping pages (027 FilterConditionsPage,
+    /// ColumnMappingPage) read from a task beyond OldTaskSettings: the file rule settings as Rule and the folder
+    /// rule settings, which OldTaskSettings keeps under Rule, as FolderRule; the content types given to documents
+    /// and to folders; the content source a run reads; the name of the settings file a run copies; and the
+    /// re-import activity files chosen by the re-import filter. The rule and content-type tables are saved and
+    /// read with the task.
+    /// </summary>
+    public partial class TaskSettings
+    {
+        /// <summary>The name of the task's settings file (TaskBase.TaskSettingsFile).</summary>
+        public const string TaskConfigName = "Details.XML";
+
+        // Field initializers run before the base constructor, which builds the tables through GenerateStructure.
+        private readonly MetadataRuleSettings _fileRule = new MetadataRuleSettings();
+        private readonly DocumentContentType _documentContentType = new DocumentContentType();
+        private readonly FolderContentType _folderContentType = new FolderContentType();
+
+        /// <summary>The file rules: which files are imported and which metadata they get.</summary>
+        public new MetadataRuleSettings Rule
+        {
+            get { return _fileRule; }
+        }
+
+        /// <summary>The folder rules.</summary>
+        public FolderMetadataRuleSettings FolderRule
+        {
+            get { return base.Rule; }
+        }
+
+        public DocumentContentType DocumentContentType
+        {
+            get { return _documentContentType; }
+        }
+
+        public FolderContentType FolderContentType
+        {
+            get { return _folderContentType; }
+        }
+
+        /// <summary>
+        /// The file a run reads its items from: the runner sets it for each task type (the task's item list, a batch
+        /// file or a metadata sheet), the activity viewer to the list it shows.
+        /// </summary>
+        public string ContentFileName { get; set; } = string.Empty;
+
+        public string ContentSheetName { get; set; } = string.Empty;
+
+        public string TaskSettingReimportActivityFile
+        {
+            get { return ReimportActivityFileName; }
+        }
+
+        public string TaskSettingReimportErrorActivityFile
+        {
+            get { return ReimportErrorActivityFileName; }
+        }
+
+        private void AddRunnerTables()
+        {
+            Dataset.Tables.Add(_fileRule.Table);
+            Dataset.Tables.Add(_fileRule.Rules.Table);
+            Dataset.Tables.Add(_documentContentType.Table);
+            Dataset.Tables.Add(_folderContentType.Table);
+        }
+    }
+}

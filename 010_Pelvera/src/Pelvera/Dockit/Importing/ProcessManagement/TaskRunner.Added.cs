@@ -1,0 +1,298 @@
+// Members of TaskRunner that its callers use and that no file of the first commit holds, written from those callers:
+// the ITaskRunner/ICheckSumUpdater members that the UI (027 TaskProgressForm, MoveItemsDialog) and the settings model
+// (TaskValidator.CheckSumUpdater) call, the validation-activity record that RunTask and the activity log update, and
+// the log and rule-table names of TaskRunner.12 and the run's own log captions (placeholders holding their own names,
+// BUILD.md; only the separators that the code splits and filters by have their plain values).
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Text;
+using System.Xml.Linq;
+using Pelvera.Windows.Application.Logging;
+using Pelvera.Windows.Application.Text;
+
+namespace Pelvera.Dockit.Importing.ProcessManagement
+{
+    public partial class TaskRunner
+    {
+        #region Log captions of the run (TaskRunner.21)
+        private const string PROCESS_MANAGER = nameof(PROCESS_MANAGER);
+        private const string TASK_NAME_UC = nameof(TASK_NAME_UC);
+        private const string CREDENTIAL = nameof(CREDENTIAL);
+        private const string USER_CREDENTIALS = nameof(USER_CREDENTIALS);
+        private const string NETWORK_CREDENTIAL = nameof(NETWORK_CREDENTIAL);
+        private const string MAPPING_TEMPLTE_FOLDER = nameof(MAPPING_TEMPLTE_FOLDER);
+        private const string PERMISSION_DOMAIN_TEMPLTE_FOLDER = nameof(PERMISSION_DOMAIN_TEMPLTE_FOLDER);
+        private const string PERMISSION_USER_TEMPLTE_FOLDER = nameof(PERMISSION_USER_TEMPLTE_FOLDER);
+        private const string PERMISSION_PERMISSION_TEMPLTE_FOLDER = nameof(PERMISSION_PERMISSION_TEMPLTE_FOLDER);
+        private const string DOMAIN_TEMPLET_VALUE = nameof(DOMAIN_TEMPLET_VALUE);
+        private const string USER_TEMPLET_VALUE = nameof(USER_TEMPLET_VALUE);
+        private const string PERMISSION_TEMPLET_VALUE = nameof(PERMISSION_TEMPLET_VALUE);
+        private const string TASK_SETTINGS_NULL = nameof(TASK_SETTINGS_NULL);
+        private const string TASK_MIGRATION = nameof(TASK_MIGRATION);
+        private const string PROVIDER_TYPE = nameof(PROVIDER_TYPE);
+        private const string PRODUCT_GLOBAL_SETTINGS = nameof(PRODUCT_GLOBAL_SETTINGS);
+        private const string FOLDER_MAPPING = nameof(FOLDER_MAPPING);
+        private const string FILE_OPTION = nameof(FILE_OPTION);
+        private const string FILE_MAPPING = nameof(FILE_MAPPING);
+        private const string CREATED_ON = nameof(CREATED_ON);
+        private const string InventoriesProcessed = nameof(InventoriesProcessed);
+        /// <summary>Put in front of a task type to mark a re-import run of it (RunTask toggles it).</summary>
+        private const string REIMPORT_TASK_PREFIX = nameof(REIMPORT_TASK_PREFIX);
+        private const string TASK_CSV_NAME = nameof(TASK_CSV_NAME);
+        private const string REIMPORT_CSV_NAME = nameof(REIMPORT_CSV_NAME);
+        private const string ReimportSuccessfulFileName = nameof(ReimportSuccessfulFileName);
+        private const string ReimportFailedFileName = nameof(ReimportFailedFileName);
+        #endregion
+
+        #region Names of TaskRunner.12 (log entries, rule-table columns, filter fragments)
+        private const string _EventIdentifier_Information = nameof(_EventIdentifier_Information);
+        private const string _EventIdentifier_Warning = nameof(_EventIdentifier_Warning);
+        private const string _MessageCategory = nameof(_MessageCategory);
+        private const string _str_MessageCategory_Information = nameof(_str_MessageCategory_Information);
+        private const string _str_MessageGetMediaAttributes = nameof(_str_MessageGetMediaAttributes);
+        private const string _MessageCopyDefaultValue = nameof(_MessageCopyDefaultValue);
+        private const string _MessageCopyMetadataRow = nameof(_MessageCopyMetadataRow);
+        private const string _MessageEmptyString = nameof(_MessageEmptyString);
+        private const string _MessageEmptyTemplate = nameof(_MessageEmptyTemplate);
+        private const string _MessageErrorOccurred = nameof(_MessageErrorOccurred);
+        private const string _MessageGetAdvancedAttributes = nameof(_MessageGetAdvancedAttributes);
+        private const string _MessageGetAdvancedProperties = nameof(_MessageGetAdvancedProperties);
+        private const string _MessageGetMediaAttributes = nameof(_MessageGetMediaAttributes);
+        private const string _MessageGetMediaEncoded = nameof(_MessageGetMediaEncoded);
+        private const string _MessageInvalidImportedDate = nameof(_MessageInvalidImportedDate);
+        private const string _MessageInvalidImportedDateCreated = nameof(_MessageInvalidImportedDateCreated);
+        private const string _MessageMetadataFileName = nameof(_MessageMetadataFileName);
+        private const string _MessageMetadataValidation = nameof(_MessageMetadataValidation);
+        private const string _MessageOriginalFileInfo = nameof(_MessageOriginalFileInfo);
+        private const string _MessageSetFileSystemProperty = nameof(_MessageSetFileSystemProperty);
+        private const string _MessageSharePointVersionError = nameof(_MessageSharePointVersionError);
+        private const string _MessageSiteRelativeUrl = nameof(_MessageSiteRelativeUrl);
+        private const string _MessageTemplateFallback = nameof(_MessageTemplateFallback);
+        private const string _MessageUsingActualFileName = nameof(_MessageUsingActualFileName);
+        private const string _str_Attributes = nameof(_str_Attributes);
+        private const string _str_Comment = nameof(_str_Comment);
+        private const string _str_CommentText = nameof(_str_CommentText);
+        private const string _str_Company = nameof(_str_Company);
+        private const string _str_Computer = nameof(_str_Computer);
+        private const string _str_Copyright = nameof(_str_Copyright);
+        private const string _str_DateAcquired = nameof(_str_DateAcquired);
+        private const string _str_DocumentLibrary = nameof(_str_DocumentLibrary);
+        private const string _str_FileName = nameof(_str_FileName);
+        private const string _str_FileNameExtension = nameof(_str_FileNameExtension);
+        private const string _str_FileSize = nameof(_str_FileSize);
+        private const string _str_FileType = nameof(_str_FileType);
+        private const string _str_Group = nameof(_str_Group);
+        private const string _str_Height = nameof(_str_Height);
+        private const string _str_ItemName = nameof(_str_ItemName);
+        private const string _str_ItemPath = nameof(_str_ItemPath);
+        private const string _str_Keywords = nameof(_str_Keywords);
+        private const string _str_MediaAvgLevel = nameof(_str_MediaAvgLevel);
+        private const string _str_MediaBitRate = nameof(_str_MediaBitRate);
+        private const string _str_MediaChannels = nameof(_str_MediaChannels);
+        private const string _str_MediaDuration = nameof(_str_MediaDuration);
+        private const string _str_MediaEncodedSoftware = nameof(_str_MediaEncodedSoftware);
+        private const string _str_MediaLengthInSeconds = nameof(_str_MediaLengthInSeconds);
+        private const string _str_MediaProtected = nameof(_str_MediaProtected);
+        private const string _str_MediaSampleRate = nameof(_str_MediaSampleRate);
+        private const string _str_MediaWriter = nameof(_str_MediaWriter);
+        private const string _str_MetadataTemplate = nameof(_str_MetadataTemplate);
+        private const string _str_NameWithoutExtension = nameof(_str_NameWithoutExtension);
+        private const string _str_Owner = nameof(_str_Owner);
+        private const string _str_ParsingPath = nameof(_str_ParsingPath);
+        private const string _str_PropertyAuthor = nameof(_str_PropertyAuthor);
+        private const string _str_Rating = nameof(_str_Rating);
+        private const string _str_Subject = nameof(_str_Subject);
+        private const string _str_TimeAccessed = nameof(_str_TimeAccessed);
+        private const string _str_TimeCreated = nameof(_str_TimeCreated);
+        private const string _str_TimeCreatedUTC = nameof(_str_TimeCreatedUTC);
+        private const string _str_TimeModified = nameof(_str_TimeModified);
+        private const string _str_TimeModifiedUTC = nameof(_str_TimeModifiedUTC);
+        private const string _str_Title = nameof(_str_Title);
+        private const string _str_User = nameof(_str_User);
+        private const string _str_Width = nameof(_str_Width);
+        private const string _txt_CreatedDate = nameof(_txt_CreatedDate);
+        private const string _txt_ModifiedDate = nameof(_txt_ModifiedDate);
+        private const string _txt_DateTimeFormat = nameof(_txt_DateTimeFormat);
+        private const string _txt_ErrorOccured = nameof(_txt_ErrorOccured);
+        private const string _txt_ImportSinceLastImported = nameof(_txt_ImportSinceLastImported);
+        private const string _txt_ImportSinceLastImportedCreated = nameof(_txt_ImportSinceLastImportedCreated);
+        private const string _txt_ImportSinceLastImportedCreatedDate = nameof(_txt_ImportSinceLastImportedCreatedDate);
+        private const string _txt_ImportSinceLastImportedModified = nameof(_txt_ImportSinceLastImportedModified);
+        // Separators: a file name is split at its last dot, a path loses a trailing slash, a filter value is quoted.
+        private const string _txt_Dot = ".";
+        private const string _txt_Path = "/";
+        private const string _txt_Quote = "'";
+        private const string _txt_And = "AND";
+        private const string _txt_LessThan = "<";
+        private const string _txt_GreaterThan = ">";
+        private const string _txt_Percentage = "%";
+        #endregion
+
+        #region Nested types (as in the migrator's runner of the same family, 018 TaskRunnerCore.62)
+        /// <summary>
+        /// Outcome of checking one metadata rule; ErrorOccurred is kept apart from NotSatisfied so a failed check is
+        /// not read as a rule that simply did not match.
+        /// </summary>
+        private enum MetadataRuleValidationResult
+        {
+            NotSatisfied,
+            Satisfied,
+            ErrorOccurred
+        }
+
+        /// <summary>The same outcome for a renaming rule.</summary>
+        private enum RenamingRuleValidationResult
+        {
+            NotSatisfied,
+            Satisfied,
+            ErrorOccurred
+        }
+
+        /// <summary>
+        /// Final state of a run. The incomplete values keep apart why a run stopped: the evaluation limit, a user
+        /// cancel, or a failure that left it unable to go on.
+        /// </summary>
+        /// <summary>Which folders below an entry get the entry's metadata (the request handlers carry it).</summary>
+        public enum FolderOption
+        {
+            UpdateTopFolderOnly,
+            UpdateAllFolders,
+            UpdateAllFoldersOnly,
+            UpdateAllFilesAndFolders
+        }
+
+        private enum ExportResult
+        {
+            NotSpecified,
+            Incomplete,
+            Complete,
+            CompletedWithWarnings,
+            InCompleteByEvalLimit,
+            InCompleteByCancellation,
+            CouldntContinue,
+            Failed,
+            TaskNotStarted
+        }
+        #endregion
+
+        #region ITaskRunner / ICheckSumUpdater
+        /// <summary>The activity log file of a run, beside its move and trace logs (TaskRunner.26).</summary>
+        private const string ActivityLogFile = @"\TaskActivity.jet";
+        private const string ErrorActivityLogFile = @"\TaskErrorActivity.jet";
+        private const string ValidationActivityFile = @"\TaskValidation.xml";
+
+        private Dictionary<TaskActivityType, string> _taskValidationActivity;
+        private Dictionary<string, Dictionary<TaskLibraryActivityType, string>> _taskLibraryValidationActivity;
+
+        /// <summary>The runner's event source: the progress form and the move dialog listen to it.</summary>
+        public Pelvera.DocKIT.TaskRunnerStatusUpdateEventSource TaskRunnerEventSource
+        {
+            get { return _eventSource; }
+        }
+
+        /// <summary>
+        /// Opens the run's activity log and error activity log in activityLogPath (each with its header row), before
+        /// RunTask; CloseTaskActivityPersistance closes them.
+        /// </summary>
+        public bool CreateTaskActivityPersistance(string activityLogPath)
+        {
+            bool success = false;
+            try
+            {
+                _activityLogPath = activityLogPath;
+                if (!Directory.Exists(activityLogPath))
+                {
+                    Directory.CreateDirectory(activityLogPath);
+                }
+                string header = StringFormat.DoubleQuotes("LoggingTime") + _textDelimiter +
+                                StringFormat.DoubleQuotes("SN") + _textDelimiter +
+                                StringFormat.DoubleQuotes("SourcePath") + _textDelimiter +
+                                StringFormat.DoubleQuotes("DestinationPath") + _textDelimiter +
+                                StringFormat.DoubleQuotes("Version") + _textDelimiter +
+                                StringFormat.DoubleQuotes("Size") + _textDelimiter +
+                                StringFormat.DoubleQuotes("Result") + _textDelimiter +
+                                StringFormat.DoubleQuotes("Remarks") + _textDelimiter +
+                                StringFormat.DoubleQuotes("Status") + _textDelimiter +
+                                StringFormat.DoubleQuotes("Info");
+                _activityLogWriter = new StreamWriter(activityLogPath + ActivityLogFile, false, Encoding.Unicode);
+                _activityLogWriter.WriteLine(header);
+                _activityLogWriter.Flush();
+                _errorActivityLogWriter = new StreamWriter(activityLogPath + ErrorActivityLogFile, false, Encoding.Unicode);
+                _errorActivityLogWriter.WriteLine(header + _textDelimiter + StringFormat.DoubleQuotes("FileVersion"));
+                _errorActivityLogWriter.Flush();
+                success = true;
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskRunner.CreateTaskActivityPersistance", "Failed to create Activity Log.", ex.Message);
+            }
+            return success;
+        }
+
+        /// <summary>
+        /// Checks a task without importing: the run goes through every step with the validation flag set, so items are
+        /// read and counted and nothing is written to the destination.
+        /// </summary>
+        public Pelvera.DocKIT.RunTaskResult ValidateTaskSettings(TaskBase taskBase)
+        {
+            _isTaskValidationRun = true;
+            return RunTask(taskBase.TaskName, false);
+        }
+
+        /// <summary>Starts an empty validation record (TaskRunner.20 Initialize).</summary>
+        private void InitializeTaskValidationActivity()
+        {
+            _taskValidationActivity = new Dictionary<TaskActivityType, string>();
+            _taskLibraryValidationActivity = new Dictionary<string, Dictionary<TaskLibraryActivityType, string>>(StringComparer.InvariantCultureIgnoreCase);
+        }
+
+        public void UpdateTaskActivity(TaskActivityType activityName, string activityValue)
+        {
+            if (_taskValidationActivity == null)
+                InitializeTaskValidationActivity();
+            _taskValidationActivity[activityName] = activityValue;
+        }
+
+        public void UpdateTaskLibraryActivity(TaskLibraryActivityType activityName, string libraryName, string activityValue)
+        {
+            if (_taskLibraryValidationActivity == null)
+                InitializeTaskValidationActivity();
+            Dictionary<TaskLibraryActivityType, string> library;
+            if (!_taskLibraryValidationActivity.TryGetValue(libraryName ?? string.Empty, out library))
+            {
+                library = new Dictionary<TaskLibraryActivityType, string>();
+                _taskLibraryValidationActivity[libraryName ?? string.Empty] = library;
+            }
+            library[activityName] = activityValue;
+        }
+
+        /// <summary>Writes the validation record to the run's folder (after each activity-log entry and once the task is read).</summary>
+        private void SerializeTaskValidationActivity()
+        {
+            try
+            {
+                if (_taskValidationActivity == null)
+                    return;
+                XElement root = new XElement("TaskValidation", new XAttribute("TaskName", _taskName ?? string.Empty));
+                foreach (KeyValuePair<TaskActivityType, string> activity in _taskValidationActivity)
+                    root.Add(new XElement("Activity", new XAttribute("Name", activity.Key.ToString()), activity.Value ?? string.Empty));
+                foreach (KeyValuePair<string, Dictionary<TaskLibraryActivityType, string>> library in _taskLibraryValidationActivity)
+                {
+                    XElement libraryElement = new XElement("Library", new XAttribute("Name", library.Key));
+                    foreach (KeyValuePair<TaskLibraryActivityType, string> activity in library.Value)
+                        libraryElement.Add(new XElement("Activity", new XAttribute("Name", activity.Key.ToString()), activity.Value ?? string.Empty));
+                    root.Add(libraryElement);
+                }
+                if (!Directory.Exists(_taskRunUpdationPath))
+                    Directory.CreateDirectory(_taskRunUpdationPath);
+                root.Save(_taskRunUpdationPath + ValidationActivityFile);
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskRunner.SerializeTaskValidationActivity", ex.Message);
+            }
+        }
+        #endregion
+    }
+}
