@@ -13,6 +13,8 @@ Namespace Pelvera.Windows.Application.UI
     Public Enum ProcessStartThreadUsage
         CreateNewThreadEverytime = 0
         ReuseExistingThreadAlways
+        ' 022's DataFileViewerDialog names this one: like every value but ReuseExistingThreadAlways, a new thread.
+        Asynchronous
     End Enum
 
 End Namespace

@@ -20,6 +20,8 @@ namespace Pelvera.DocKIT.AllList.Updating
                 public static string AppDataLinkMappingFolder => nameof(AppDataLinkMappingFolder);
                 public static string BatchUpdatingLog => nameof(BatchUpdatingLog);
                 public static string FromClientIDBatchUpdatingErrorLog => nameof(FromClientIDBatchUpdatingErrorLog);
+                public static string ListItemProcessCountFile => nameof(ListItemProcessCountFile);
+                public static string ListSettingsFile => nameof(ListSettingsFile);
                 public static string Result => nameof(Result);
                 public static string Task => nameof(Task);
             }

@@ -8,6 +8,7 @@ using System.Net;
 using System.Text;
 using Pelvera.DMS;
 using Pelvera.DocKIT.AllList.Updating.Model;
+using Pelvera.DocKIT.AllList.Updating.Schema;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Logging;
@@ -98,6 +99,10 @@ namespace Pelvera.DocKIT.AllList.Updating
         private StreamWriter _activityLogWriter;
         private StreamWriter _errorActivityLogWriter;
 
+        // The run's statistics and the list it worked on, saved for the result viewers (TaskRunnerCore.17).
+        private readonly ExportProcessResult _exportProcessResult = new ExportProcessResult();
+        private readonly LibrarySettings _librarySettingsSet = new LibrarySettings();
+
         #endregion Fields
 
         /// <summary>
@@ -119,6 +124,18 @@ namespace Pelvera.DocKIT.AllList.Updating
         public TaskRunnerEventSource TaskRunnerEventSource
         {
             get { return _eventSource; }
+        }
+
+        /// <summary>The run's process counts (TaskRunnerCore.17); a result viewer reads a saved run into it.</summary>
+        public ExportProcessResult ListItemProcessCountSet
+        {
+            get { return _exportProcessResult; }
+        }
+
+        /// <summary>The lists the run worked on (TaskRunnerCore.17); a result viewer reads a saved run into it.</summary>
+        public LibrarySettings LibrarySettingsSet
+        {
+            get { return _librarySettingsSet; }
         }
 
         public bool IsTaskSoftCancelSignaled
@@ -637,10 +654,45 @@ namespace Pelvera.DocKIT.AllList.Updating
                 {
                     _resultTable.WriteXml(_taskSettings.GetResultSettingsPath(), XmlWriteMode.WriteSchema);
                 }
+                TrackListItemProcessCount();
             }
             catch (Exception ex)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(MigrationSettings.Constants.FileNames.BatchUpdatingLog, MigrationSettings.LocalizedResStrings.Current.LogMessages.ErrorDisposingMethod, ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Records the run's counts for its list and the list itself, and saves both beside the activity log,
+        /// where the result viewer reads them (TaskRunnerCore.17 TrackListItemProcessCount and
+        /// InitializeLibrarySettings; saved as the migrator's TaskRunnerCore saves its export result and
+        /// library settings). Nothing is saved without an activity log.
+        /// </summary>
+        private void TrackListItemProcessCount()
+        {
+            string libraryName = _taskSettings.DestinationSite.TargetLibraryUrl;
+            ExportProcessResult.TaskProcessDetailsRow details = _exportProcessResult.TaskProcessDetails.NewTaskProcessDetailsRow();
+            details.TotalTaskErrorCount = _failureCount;
+            _exportProcessResult.TaskProcessDetails.AddTaskProcessDetailsRow(details);
+
+            ExportProcessResult.ListProcessStatisticsRow statistics = _exportProcessResult.ListProcessStatistics.NewListProcessStatisticsRow();
+            statistics.LibraryName = libraryName;
+            statistics.TotalFiles = _totalProcessedCount;
+            statistics.FilesCreated = lookupCreatedCount;
+            statistics.FilesDeleted = lookupDeletedCount;
+            statistics.FilesExported = lookupOverwrittenCount;
+            statistics.FoldersCreated = lookupFoldersCreatedCount;
+            statistics.FoldersDeleted = lookupFoldersDeletedCount;
+            statistics.TotalErrors = lookupFailureCount + lookupFolderFailureCount;
+            _exportProcessResult.ListProcessStatistics.AddListProcessStatisticsRow(statistics);
+
+            _librarySettingsSet.Library.Rows.Add(libraryName, _taskSettings.DestinationSite.URL.TrimEnd('/') + "/" + libraryName);
+            _librarySettingsSet.ExportLibraryPair.Rows.Add(1, _taskSettings.BatchOptions.BatchFileName, libraryName);
+
+            if (_activityLogPath != null)
+            {
+                _exportProcessResult.WriteXml(Path.Combine(_activityLogPath, MigrationSettings.Constants.FileNames.ListItemProcessCountFile));
+                _librarySettingsSet.WriteXml(Path.Combine(_activityLogPath, MigrationSettings.Constants.FileNames.ListSettingsFile));
             }
         }
 
