@@ -1,5 +1,6 @@
 // Part of the program's own remote object model as the list exporter (013) calls it: a list's column
-// definitions (the remote field under the name 013 uses) and the list node of an exported list tree.
+// definitions (the remote field under the name 013 uses), the list an export runs on (ExportContext) and the list
+// node of an exported list tree.
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
 
@@ -11,6 +12,34 @@ namespace __n9571a7e38acef1757c493517
         public ColumnDefinition(SPField field) : base(field)
         {
         }
+
+        // The names 013's metadata writers and column info (ListExport/MetadataStructure.cs) read a column by.
+        /// <summary>Display name (the metadata file's column header).</summary>
+        public string GetColumnName() { return Field.DisplayName; }
+        public string GetName() { return Field.DisplayName; }
+        /// <summary>Internal name.</summary>
+        public string GetFieldName() { return Field.InternalName; }
+        /// <summary>Field type name (Text, Note, Lookup, …).</summary>
+        public string GetTypeName() { return Field.Type; }
+        public string GetFieldKind() { return Field.Type; }
+        public string GetFieldType() { return Field.Type; }
+        public bool IsReadOnly() { return Field.ReadOnlyField; }
+        public bool IsVisible() { return !Field.Hidden; }
+        public string GetSourceType() { return Field.SourceID; }
+        /// <summary>The column's schema element, as the list structure file holds it.</summary>
+        public System.Xml.XmlNode GetExportNode() { return Field.FieldNode; }
+
+        // The same under the names the engine ListExporter (013) reads a column by.
+        public string GetInternalName() { return Field.InternalName; }
+        public string GetDisplayName() { return Field.DisplayName; }
+        public string GetColumnDisplayName() { return Field.DisplayName; }
+        public string GetItemColumnFieldType() { return Field.Type; }
+        public System.Xml.XmlNode GetColumnNode() { return Field.FieldNode; }
+
+        /// <summary>True for a column the list hides from its forms.</summary>
+        public bool __n0d854899206c6f0fc274e1f1() { return Field.Hidden; }
+        /// <summary>True for a column of the list's base type (not added by a user).</summary>
+        public bool __n9b0c9453e3f0e04cee73e708() { return Field.FromBaseType; }
     }
 
     /// <summary>The column definitions of a list.</summary>
@@ -26,6 +55,78 @@ namespace __n9571a7e38acef1757c493517
             {
                 Add(new ColumnDefinition(field));
             }
+        }
+
+        /// <summary>This list's column with the internal name of the given one; the given column where the list has none.</summary>
+        public ColumnDefinition FohdxZ(ColumnDefinition column)
+        {
+            foreach (ColumnDefinition own in this)
+            {
+                if (string.Equals(own.d6vDpZ(), column.d6vDpZ(), System.StringComparison.Ordinal)) return own;
+            }
+            return column;
+        }
+
+        /// <summary>The column with this internal name, else the one with this title; null when none.</summary>
+        public ColumnDefinition __ne4c57ab5376b93f4b1464415(string name)
+        {
+            foreach (ColumnDefinition column in this)
+            {
+                if (string.Equals(column.d6vDpZ(), name, System.StringComparison.Ordinal)) return column;
+            }
+            foreach (ColumnDefinition column in this)
+            {
+                if (string.Equals(column.ytPx1Z(), name, System.StringComparison.OrdinalIgnoreCase)) return column;
+            }
+            return null;
+        }
+    }
+
+    /// <summary>The list an export is running on, as 013's metadata column selection reads it.</summary>
+    public class ExportContext
+    {
+        private readonly SPList _list;
+        private __n456d25e4a4fa10c95adecd8b _columns;
+
+        public ExportContext(SPList list)
+        {
+            _list = list;
+        }
+
+        /// <summary>The 032 list behind this one.</summary>
+        public SPList List
+        {
+            get { return _list; }
+        }
+
+        /// <summary>The list's columns, read once from the server.</summary>
+        public __n456d25e4a4fa10c95adecd8b __nec6e1c77fb34b500939e1aa0()
+        {
+            if (_columns == null) _columns = new __n456d25e4a4fa10c95adecd8b(_list.Fields);
+            return _columns;
+        }
+
+        // The list as the engine ListExporter (013) reads it.
+        public string GetTitle() { return _list.Title; }
+        public string GetUrl() { return _list.AbsoluteUrl; }
+        public System.Guid GetId() { return _list.ID; }
+        public int GetBaseTemplate() { return _list.ServerTemplate; }
+        public SPWeb GetParentWeb() { return _list.ParentWeb; }
+        public SPFolder GetRootFolder() { return _list.Root; }
+        public SPFieldCollection GetFields() { return _list.Fields; }
+        public string GetName() { return _list.Name; }
+        public string GetCurrentListUrl() { return _list.AbsoluteUrl; }
+        public string GetServerRelativeUrl() { return _list.ServerRelativeUrl; }
+        public string GetWebUrl() { return _list.WebFullUrl; }
+        public System.Guid GetWebId() { return _list.ParentWeb.ID; }
+        public int GetLocaleId() { return _list.ParentWeb.LCID; }
+        public string GetCultureName() { return new System.Globalization.CultureInfo(_list.ParentWeb.LCID).Name; }
+
+        /// <summary>The web node the list is in.</summary>
+        public ListNode KsvQaZ() { return new ListNode(_list.ParentWeb); }
+
+        public void Dispose()
+        {
         }
     }
 

@@ -18,6 +18,7 @@ namespace ListExporter.Tests
     /// FileMetadataWriter.Open picks for the task's format (CSV, XLSX or XML), in the order the item exporters
     /// call it: create, start the sheet, the column headers, the rows, close.
     /// </summary>
+    [Collection(EngineSettings.Name)]
     public class SharePointListExporterTests : IDisposable
     {
         private readonly string folder = Path.Combine(Path.GetTempPath(), "listexporter-014-" + Guid.NewGuid().ToString("N"));

@@ -19,6 +19,11 @@ namespace Pelvera.SharePoint.Core
         {
         }
 
+        /// <summary>A value made by a synchronous factory, run on the thread pool on first use.</summary>
+        public AsyncLazy(Func<T> valueFactory, LazyThreadSafetyMode mode) : base(() => Task.Run(valueFactory), mode)
+        {
+        }
+
         public TaskAwaiter<T> GetAwaiter()
         {
             return Value.GetAwaiter();
@@ -34,6 +39,14 @@ namespace Pelvera.SharePoint.Core
         SharePoint2013 = 3,
         SharePoint2016 = 4,
         SharePointOnline = 5,
+        // The same families under the names that 014's export engine uses.
+        SP2007 = SharePoint2007,
+        SP2010 = SharePoint2010,
+        SP2013 = SharePoint2013,
+        F2013 = SharePoint2013,
+        WSS2013 = SharePoint2013,
+        SP2016 = SharePoint2016,
+        SPO = SharePointOnline,
     }
 
     /// <summary>Base type of a list (SharePoint's BaseType values).</summary>

@@ -13,6 +13,16 @@ namespace ExportHostModel
         {
             return CultureInfo.CurrentCulture.TextInfo.ListSeparator;
         }
+
+        public string GetListSeparator()
+        {
+            return __n7ad174279e48c03a8958ff8e();
+        }
+
+        public string GetFieldSeparator()
+        {
+            return __n7ad174279e48c03a8958ff8e();
+        }
     }
 
     public static class ConnectionBuilder
@@ -55,6 +65,73 @@ namespace CryptoHelper
         public static string Unescape(string value)
         {
             return (value ?? string.Empty).Replace("''", "'");
+        }
+
+        /// <summary>A value for a connection string: quoted where it holds a separator or quote.</summary>
+        public static string Format(string value)
+        {
+            value = value ?? string.Empty;
+            return value.IndexOfAny(new[] { ';', '\'', '"' }) >= 0 ? "\"" + value.Replace("\"", "\"\"") + "\"" : value;
+        }
+
+        public static string Decode(string value)
+        {
+            return Unescape(value);
+        }
+
+        /// <summary>A value for an XML attribute of a CAML fragment (a view field's name).</summary>
+        public static string EncodeValue(string value)
+        {
+            return System.Security.SecurityElement.Escape(value ?? string.Empty);
+        }
+
+        /// <summary>True where the value starts with the prefix (a url that lies under another).</summary>
+        public static bool __n23ba5b2611ecc51b6cc8f592(string value, string prefix)
+        {
+            return (value ?? string.Empty).StartsWith(prefix ?? string.Empty, System.StringComparison.Ordinal);
+        }
+    }
+}
+
+namespace ExportHostModel
+{
+    /// <summary>The product's settings folder and the checks of names the exporter writes to disk.</summary>
+    public static class PathValidator
+    {
+        /// <summary>The list exporter's settings folder (beside its tasks), with a trailing separator.</summary>
+        public static string GetSettingsPath()
+        {
+            return Path.GetDirectoryName(Pelvera.SPListX.TaskBase.TasksRoot) + Path.DirectorySeparatorChar;
+        }
+
+        public static string __n7e8286fcb9486e9e54fdd690()
+        {
+            return GetSettingsPath();
+        }
+
+        /// <summary>True for a name that holds none of the characters a file name cannot hold.</summary>
+        public static bool IsValid(string name)
+        {
+            return !string.IsNullOrEmpty(name) && name.IndexOfAny(Path.GetInvalidFileNameChars()) < 0;
+        }
+    }
+
+    /// <summary>Saved sign-in profiles: the program's profile store (Pelvera.DMS.ProfileManagerBase).</summary>
+    public static class CredentialProvider
+    {
+        public static System.Net.ICredentials GetCredentials(string profileName)
+        {
+            return Pelvera.DMS.ProfileManagerBase.GetNetworkCredential(profileName);
+        }
+
+        public static System.Net.ICredentials GetCredential(string profileName)
+        {
+            return GetCredentials(profileName);
+        }
+
+        public static System.Net.ICredentials Decrypt(string profileName)
+        {
+            return GetCredentials(profileName);
         }
     }
 }

@@ -9,6 +9,9 @@ namespace Diagnostics
 
         public static LogProvider GetInstance() { return instance; }
         public static LogProvider eWkNW() { return instance; }
+        public static LogProvider GetManager() { return instance; }
+        public static LogProvider GetLogger() { return instance; }
+        public static LogProvider Instance() { return instance; }
 
         public bool WriteToLog(string moduleName, string functionName, params object[] messages)
         {

@@ -21,6 +21,16 @@ namespace ExportHostModel
             }
         }
 
+        public static T Load(string path)
+        {
+            return Deserialize(path);
+        }
+
+        public static T gsv3p(string path)
+        {
+            return Deserialize(path);
+        }
+
         public static void Serialize(T value, string path)
         {
             Directory.CreateDirectory(Path.GetDirectoryName(path));

@@ -7,7 +7,7 @@ using System.Xml.Serialization;
 namespace Pelvera.SPListX
 {
     [Serializable]
-    public class TaskBase
+    public partial class TaskBase
     {
         private string _taskLocation = string.Empty;
         private string _exportMode = string.Empty;
@@ -27,6 +27,19 @@ namespace Pelvera.SPListX
         {
             get { return _exportMode; }
             set { _exportMode = value ?? string.Empty; }
+        }
+
+        private Pelvera.Windows.Application.Schedule.ScheduleTaskSettings _scheduleSettings;
+
+        /// <summary>The task's schedule (kept by the scheduler, not in the settings file).</summary>
+        [XmlIgnore]
+        public Pelvera.Windows.Application.Schedule.ScheduleTaskSettings ScheduleSettings
+        {
+            get
+            {
+                if (_scheduleSettings == null) _scheduleSettings = new Pelvera.Windows.Application.Schedule.ScheduleTaskSettings(TaskName, 0);
+                return _scheduleSettings;
+            }
         }
 
         public TaskBase() : this("", "") { }
@@ -61,6 +74,17 @@ namespace Pelvera.SPListX
         public string GetItemsFilePath()
         {
             return Path.Combine(GetFolder(), "Items.xml");
+        }
+
+        // The task's two files under the names the engine ListExporter copies them by before a run.
+        public string GetTaskFilePath()
+        {
+            return GetSettingsPath();
+        }
+
+        public string GetOptionsFilePath()
+        {
+            return GetItemsFilePath();
         }
 
         private string GetFolder()

@@ -11,8 +11,8 @@ namespace ListExport
 {
     /// <summary>
     /// Writes column metadata into one table of a desktop database through OLE DB. Open creates or
-    /// opens the file, WriteItems creates or reuses the table and prepares the insert command,
-    /// BuildRow and AddCurrentRow stage rows, and Close saves whatever is still pending.
+    /// opens the file, WriteRows creates or reuses the table and prepares the insert command,
+    /// WriteFooter and Flush stage rows, and Close saves whatever is still pending.
     /// </summary>
     class AccessExporter : ExportWriterBase
     {
@@ -60,7 +60,7 @@ namespace ListExport
         protected List<String> columnNames;
 
         /// <summary>
-        /// Count of rows added since this instance was created. AddCurrentRow flushes to the
+        /// Count of rows added since this instance was created. Flush flushes to the
         /// database each time this reaches a multiple of 1000.
         /// </summary>
         private int DtRowCount;
@@ -243,12 +243,12 @@ namespace ListExport
         /// unless append mode found a matching one, and then loads the table with an insert command
         /// bound to each column.
         /// </summary>
-        internal override void WriteItems(System.Collections.IEnumerator columnItems)
+        internal override void WriteRows(System.Collections.IEnumerator columnItems)
         {
             FieldSpec altrheader = null;
 
 
-            ExportColumns.ColumnDefinition itemrule = null;
+            ColumnDefinition itemrule = null;
 
             OleDbCommand OleDbCommandas;
             string InstQue = null;
@@ -281,7 +281,7 @@ namespace ListExport
                 {
                     while (columnItems.MoveNext())
                     {
-                        itemrule = (ExportColumns.ColumnDefinition)columnItems.Current;
+                        itemrule = (ColumnDefinition)columnItems.Current;
 
                         string tp = FindAlternateHeader(alHeaders, itemrule.GetFieldName());
                         if (string.IsNullOrEmpty(tp) == true)
@@ -379,7 +379,7 @@ namespace ListExport
         /// <summary>
         /// Builds a new row from the header values.
         /// </summary>
-        internal override void BuildRow()
+        internal override void WriteFooter()
         {
             Object objval = null;
 
@@ -391,7 +391,7 @@ namespace ListExport
                 
                 try
                 {
-                    // SetColumnValue uses columnIndex as its write cursor. Resetting it to 0 here
+                    // WriteText uses columnIndex as its write cursor. Resetting it to 0 here
                     // lines column i of the row up with HeaderFields[i].
                     columnIndex = 0;
                     currentRow = dataTable.NewRow();
@@ -402,9 +402,9 @@ namespace ListExport
                     for (int i = 0; i < HeaderFields.Count; i++)
                     {
                         objval = headersTL[HeaderFields[i].Key];
-                        // Null values go in as empty strings. SetColumnValue leaves blank values
+                        // Null values go in as empty strings. WriteText leaves blank values
                         // unset, so those cells stay DBNull.
-                        SetColumnValue(objval != null ? objval.ToString() : "");
+                        WriteText(objval != null ? objval.ToString() : "");
                     }
                 }
                 catch (OleDbException ex)
@@ -425,7 +425,7 @@ namespace ListExport
             }
         }
 
-        internal override void SetColumnValue(string valobj)
+        internal override void WriteText(string valobj)
         {
             bool succeeded = false;
             string vobj = "";
@@ -453,7 +453,7 @@ namespace ListExport
             }
             catch (Exception ex)
             {
-                // The name used in the error message comes from ColumnFields, while BuildRow walks
+                // The name used in the error message comes from ColumnFields, while WriteFooter walks
                 // HeaderFields. The message is accurate only when the two lists have the same
                 // order.
                 columnName = ColumnFields[index].Key;
@@ -474,7 +474,7 @@ namespace ListExport
         /// <summary>
         /// Adds the current row to the table.
         /// </summary>
-        internal override void AddCurrentRow()
+        internal override void Flush()
         {
             bool succeeded = false;
             try
@@ -545,7 +545,7 @@ namespace ListExport
         public bool LoadTable()
         {
             bool diesEdge = false;
-            // Assumes connection is not null. WriteItems checks this, but ColumnsMatchQuery calls
+            // Assumes connection is not null. WriteRows checks this, but ColumnsMatchQuery calls
             // this method without checking.
             if (connection.State == ConnectionState.Open)
             {
@@ -576,7 +576,7 @@ namespace ListExport
                         dataAdapter.Fill(dataSet, tableName);
                         dataTable = dataSet.Tables[tableName];
 
-                        // The insert command is attached only after WriteItems has built its text.
+                        // The insert command is attached only after WriteRows has built its text.
                         // A load from ColumnsMatchQuery beforehand gives a select-only adapter.
                         if (string.IsNullOrEmpty(insertCommandText) == false)
                         {

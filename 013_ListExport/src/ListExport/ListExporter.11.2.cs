@@ -274,7 +274,7 @@ namespace ListExport
             {
                 // Reset before any call so a failed lookup never returns a type left over from an
                 // earlier call.
-                clientObject = RemoteObjectType.UnKnown;
+                clientObject = RemoteObjectType.Unknown;
                 string _webUrl = string.Empty;
                 _cObject = ClientContext.OpenWeb(dataURL, ref _webUrl, null);
                 _retVal = _cObject.GetObject(dataURL, ref clientObject);
@@ -314,7 +314,7 @@ namespace ListExport
         /// creates or appends to that view's metadata file. It also records the result row, the
         /// membership file and the permission rows.
         /// </summary>
-        private void ExportMetadata(global::ExportContext siteDefinition, Guid viewGuid, string viewTitle)
+        private void ExportMetadata(__n9571a7e38acef1757c493517.ExportContext siteDefinition, Guid viewGuid, string viewTitle)
         {
             string metadataFilePath = "";
             List<MetadataColumn> columnInformation = new List<MetadataColumn>();
@@ -603,7 +603,7 @@ namespace ListExport
         /// result row matches it, otherwise it appends, overwrites or creates according to the
         /// options.
         /// </summary>
-        private void ExportMetadata(global::ExportContext siteDefinition, string viewTitle)
+        private void ExportMetadata(__n9571a7e38acef1757c493517.ExportContext siteDefinition, string viewTitle)
         {
             string metadataFilePath = "";
             if ((_taskoptions.Metadata.CreateMetadataFile))
@@ -782,7 +782,7 @@ namespace ListExport
         /// option is on. The site row is keyed by the parent web's URL, the list row by the list's
         /// own URL.
         /// </summary>
-        private void ExportPermissions(global::ExportContext siteDefinition)
+        private void ExportPermissions(__n9571a7e38acef1757c493517.ExportContext siteDefinition)
         {
             try
             {

@@ -14,7 +14,7 @@ using System.DirectoryServices.AccountManagement;
 using Diagnostics;
 using ExportHostModel;
 using ExportSettingsModel;
-using ExportSchema;
+using __n9571a7e38acef1757c493517;
 
 namespace ListExport
 {
@@ -25,7 +25,7 @@ namespace ListExport
         /// the old view and the client context are closed and set to null, so no handle from a
         /// previous run stays in use.
         /// </summary>
-        private void InitializeExport(ExportSchema.ExportContext siteDetail, ref ColumnCollectionView excelAccess, bool isexportPhysicalfile)
+        private void InitializeExport(__n9571a7e38acef1757c493517.ExportContext siteDetail, ref ColumnCollectionView excelAccess, bool isexportPhysicalfile)
         {
             if (isexportPhysicalfile == true)
             {
@@ -51,7 +51,7 @@ namespace ListExport
             if (ExportSettings.Metadata.MetadataType == MetadataOptions.ExportMetadataType.View ||
                 (ExportSettings.FileOptions.ExportPhysicalFile == true
                 && ExportSettings.Metadata.CreateMetadataFile == false
-                && ExportSettings.ViewOptions.ViewOptionType != ViewOptions.ViewType.None
+                && ExportSettings.ViewOptions.ViewOptionType != ViewOptions.ExportViewOption.DoNotExportView
                 ))
             {
                 excelAccess = new ColumnCollectionView(siteDetail, ExportSettings.Metadata.MetadataColumns.AsReadOnly(), ExportSettings.Metadata.ExportMetadataColumns, true);
@@ -62,7 +62,7 @@ namespace ListExport
             }
             // The progress row below is added only when the view produced an output path.
             metadataFilePath = excelAccess.OutputFilePath;
-            if (ExportSettings.Metadata.ExportMetadataColumns != MetadataOptions.AdvancedMetadata.Disable)
+            if (ExportSettings.Metadata.ExportMetadataColumns != MetadataOptions.ExportMetadataColumnsOptions.DoNotExport)
             {
                 if (columntypecollection != null)
                 {

@@ -6,7 +6,7 @@ using System.Text;
 using System.IO;
 
 using Pelvera.SPListX.Exporting.Model;
-using Pelvera.SPListX.Exporting.Model.MetadataOptions;
+using static Pelvera.SPListX.Exporting.Model.MetadataOptions;
 
 namespace ListExport
 {
@@ -15,7 +15,7 @@ namespace ListExport
 		//<summary> 
         //To track the completed and failed source object 
         //</summary> 
-        private void SaveListRecord(global::ExportContext pObj)
+        private void SaveListRecord(__n9571a7e38acef1757c493517.ExportContext pObj)
         {
             try
             {
@@ -43,9 +43,9 @@ namespace ListExport
                     });
 
                     //To Track Metadata properties
-                    if (ExportSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.NoMetadata)
+                    if (ExportSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.DoNotExport)
                     {
-                        global::ColumnDefinition objMetadataUnit = null;
+                        ColumnDefinition objMetadataUnit = null;
                         if (ExportSettings.Metadata.ExportMetadataColumns == ExportMetadataColumnsOptions.ExportSelected)
                         {
                             foreach (string strName in ColumnList.bpc.Keys)
@@ -78,7 +78,7 @@ namespace ListExport
                         {
                             // When metadata export is neither off nor limited to a selection,
                             // every known column gets a row flagged true.
-                            foreach (global::ColumnDefinition objMetadataUnit1 in ColumnList.bpb)
+                            foreach (ColumnDefinition objMetadataUnit1 in ColumnList.bpb)
                             {
                                 _MetaDataTable.Rows.Add(new object[]{
                                     pObj.__na125081a0ea7a5c88b26f709(), 
@@ -94,7 +94,7 @@ namespace ListExport
                     // The first version in the sequence is flagged true and every later one false,
                     // so the flag depends on the order this sequence returns. Reordering it would
                     // mark a different version.
-                    foreach (global::ContentTypeInfo versionHistoryUnit in pObj.__nbdad10256f4eaa36bf307de3())
+                    foreach (__n9571a7e38acef1757c493517.ContentTypeInfo versionHistoryUnit in pObj.__nbdad10256f4eaa36bf307de3())
                     {
                         _VerHistoryTable.Rows.Add(new object[]{
                                     pObj.__na125081a0ea7a5c88b26f709(), 
@@ -106,7 +106,7 @@ namespace ListExport
                         isLastVersion = false;
                     }
                     //To Track Permissions
-                    foreach (global::ColumnDefinition objPermissionUnit in pObj.__nec6e1c77fb34b500939e1aa0())
+                    foreach (ColumnDefinition objPermissionUnit in pObj.__nec6e1c77fb34b500939e1aa0())
                     {
                         _PermissionTable.Rows.Add(new object[]{
                                     pObj.__na125081a0ea7a5c88b26f709(), 
@@ -122,7 +122,7 @@ namespace ListExport
                             // Each configured field counts as present when any unit's name matches
                             // its display name, ignoring case and culture. The scan runs over the
                             // current item's units, not those of the record being saved.
-                            foreach (global::ColumnDefinition objPermissionUnit in _CurrentItem.__nec6e1c77fb34b500939e1aa0())
+                            foreach (ColumnDefinition objPermissionUnit in _CurrentItem.__nec6e1c77fb34b500939e1aa0())
                             {
                                 if (string.Equals(objPermissionUnit.ytPx1Z(), fDisplayName.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                     isPresent = true;

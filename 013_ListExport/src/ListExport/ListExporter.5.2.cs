@@ -7,7 +7,7 @@ using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.SPListX.Exporting.Model;
 
 using ExportVersionType = Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType;
-using MetadataColumns = Pelvera.SPListX.Exporting.Model.Metadata.MetadataColumns;
+using MetadataColumns = Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataColumnsOptions;
 
 namespace ListExport
 {
@@ -127,7 +127,7 @@ namespace ListExport
                                             skipped = false;
                                             this.versionText = version.GetVersionNumber().ToString();
                                             this.versionCount++;
-                                            if (ExportSettings.Metadata.ExportMetadataColumns != MetadataColumns.None)
+                                            if (ExportSettings.Metadata.ExportMetadataColumns != MetadataColumns.DoNotExport)
                                             {
                                                 // Task.Result blocks until the permission task ends.
                                                 // It rethrows a task failure wrapped in an

@@ -7,7 +7,7 @@ using System.Runtime.InteropServices;
 using System.Text;
 using System.Web;
 using Diagnostics;
-using ExportData;
+using __n9571a7e38acef1757c493517;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.SPListX.Exporting.Model;
@@ -469,7 +469,7 @@ namespace ListExport
         /// on the source kind and the physical file, metadata and permission settings. Does nothing
         /// unless the writer exists and is ready.
         /// </summary>
-        private void WriteHeaders(ExportData.ExportContext context)
+        private void WriteHeaders(__n9571a7e38acef1757c493517.ExportContext context)
         {
             if (metadataWriter != null && metadataWriter.IsReady)
             {
@@ -570,7 +570,7 @@ namespace ListExport
         /// string when it parses under the context culture as UTC. Values that do not parse are
         /// kept as read.
         /// </summary>
-        private void ParseDates(Hashtable properties, ExportData.ExportContext context, ref string modifiedby, ref string modifiedon)
+        private void ParseDates(Hashtable properties, __n9571a7e38acef1757c493517.ExportContext context, ref string modifiedby, ref string modifiedon)
         {
             try
             {
@@ -760,7 +760,7 @@ namespace ListExport
         /// field values keyed by canonical type, normalising dates and users. Errors per column are
         /// collected and appended to errorSummary.
         /// </summary>
-        private void ApplyFieldValues(ExportData.ExportContext context, bool useItemValues, Hashtable itemValues, Hashtable fieldValues)
+        private void ApplyFieldValues(__n9571a7e38acef1757c493517.ExportContext context, bool useItemValues, Hashtable itemValues, Hashtable fieldValues)
         {
             object value = null;
             string columnName = string.Empty;

@@ -15,7 +15,7 @@ namespace ListExport
         #region Metadata Files
         #region All Listitem
 
-        private double ExportListItems(global::ExportContext listItem, Hashtable fields, Hashtable dictStructureUrls, string metaDataFileName, string metaDataStorageFolderPath, System.Guid objectGuid, bool isBestVersion)
+        private double ExportListItems(__n9571a7e38acef1757c493517.ExportContext listItem, Hashtable fields, Hashtable dictStructureUrls, string metaDataFileName, string metaDataStorageFolderPath, System.Guid objectGuid, bool isBestVersion)
         {
 
             double totalItemExportSize = 0;
@@ -209,7 +209,7 @@ namespace ListExport
         /// <summary>
         /// FillExportRecord used for adding Metadata info for documents and file attachments
         /// </summary>
-        private void FillExportRecord(global::ExportContext listItem, Hashtable fields, string metaDataFileName, string metaDataStorageFolderPath, Guid objectGuid, Dictionary<string, string> listFields)
+        private void FillExportRecord(__n9571a7e38acef1757c493517.ExportContext listItem, Hashtable fields, string metaDataFileName, string metaDataStorageFolderPath, Guid objectGuid, Dictionary<string, string> listFields)
         {
             if (xmlHelper == null)
             {
@@ -596,7 +596,7 @@ namespace ListExport
                     xmlGenTable.AcceptChanges();
 
                     int lastIndex = 0;
-                    if (!ExportSettings.ViewOptions.IsViewOnly || ExportSettings.ViewOptions.ViewOptionType == SPViewType.None)
+                    if (!ExportSettings.ViewOptions.IsViewOnly || ExportSettings.ViewOptions.ViewOptionType == ViewOptions.ExportViewOption.DoNotExportView)
                     {
                         if (ExportSettings.Metadata.MetadataType != MetadataOptions.ExportMetadataType.View)
                         {

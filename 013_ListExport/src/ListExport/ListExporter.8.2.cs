@@ -1,6 +1,6 @@
 using Diagnostics;
 using ExportHostModel;
-using SiteModel;
+using __n9571a7e38acef1757c493517;
 using ListExport;
 using Microsoft.SharePoint.Client;
 using System;
@@ -14,10 +14,10 @@ using System.IO;
 using System.DirectoryServices.AccountManagement;
 using System.Xml;
 using Pelvera.SharePoint.Remoting;
-using Pelvera.SPListX.Exporting.Model.ViewOptions;
+using static Pelvera.SPListX.Exporting.Model.ViewOptions;
 using Pelvera.SPListX.Exporting.Model;
 using Pelvera.SPListX.Exporting;
-using Pelvera.SPListX.Exporting.Model.MetadataOptions;
+using static Pelvera.SPListX.Exporting.Model.MetadataOptions;
 
 
 namespace ListExport
@@ -216,7 +216,7 @@ namespace ListExport
 						ret = ExportListItem(siteUrl, listUrl, SPListXData, id, data, null, new ExportItemInfo(path));
 					}
 				}
-				else if (ExportSettings.ViewOptions.IsViewOnly && ExportSettings.ViewOptions.ViewOptionType != ExportViewOption.None)
+				else if (ExportSettings.ViewOptions.IsViewOnly && ExportSettings.ViewOptions.ViewOptionType != ExportViewOption.DoNotExportView)
 				{
 					viewTypes = GetViewsToExport(ExportSettings.ViewOptions.ViewOptionType);
 				}
@@ -727,7 +727,7 @@ namespace ListExport
 			}
 		}
 		
-		private void ReadItemExportFlags(SiteModel.ExportItemInfo sitehierarchyitem, ref bool exportattach, ref bool Exportversion)
+		private void ReadItemExportFlags(__n9571a7e38acef1757c493517.ExportItemInfo sitehierarchyitem, ref bool exportattach, ref bool Exportversion)
 		{
 			try
 			{

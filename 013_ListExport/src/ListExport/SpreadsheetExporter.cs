@@ -170,7 +170,7 @@ namespace ListExport
             }
         }
 
-        internal override void WriteRecords(IEnumerator en)
+        internal override void WriteRows(IEnumerator en)
         {
             FieldSpec fieldSpec = null;
 
@@ -339,7 +339,7 @@ namespace ListExport
 
         }
 
-        internal override void PrepareRow()
+        internal override void WriteFooter()
         {
             object obj2 = null;
             this.qi.MetadataRemarks = "";
@@ -350,14 +350,14 @@ namespace ListExport
                 {
                     this.columnIndex = 0;
                     this.currentRow = this.dataTable.NewRow();
-                    // Cells are filled in field order; SetCellValue moves through the row by its
+                    // Cells are filled in field order; WriteText moves through the row by its
                     // own counter, so each value must be passed in the same order as the columns.
                     for (int i = 0; i < this.qg.Count; i++)
                     {
-                        // A field with no value becomes an empty string, and SetCellValue leaves
+                        // A field with no value becomes an empty string, and WriteText leaves
                         // blank text unwritten, so that cell keeps its default.
                         obj2 = MjEBSZ[qg[i].Key];
-                        this.SetCellValue(((obj2 != null) ? obj2.ToString() : ""));
+                        this.WriteText(((obj2 != null) ? obj2.ToString() : ""));
                     }
                 }
                 catch (OleDbException ex)
@@ -375,7 +375,7 @@ namespace ListExport
             }
         }
 
-        internal override void SetCellValue(string data)
+        internal override void WriteText(string data)
         {
             bool flag = false;
             string expr = "";
@@ -424,7 +424,7 @@ namespace ListExport
             }
         }
 
-        internal override void CommitRow()
+        internal override void Flush()
         {
             bool flag = false;
             try
@@ -461,9 +461,9 @@ namespace ListExport
                         this.tableName = StringTable.ReadStringAt8742Len10() + this.tableNameIndex;
                         this.tableNameIndex++;
                     }
-                    // WriteRecords rewinds the saved enumerator and builds the new sheet's create
+                    // WriteRows rewinds the saved enumerator and builds the new sheet's create
                     // and insert statements from it.
-                    this.WriteRecords(this.recordEnumerator);
+                    this.WriteRows(this.recordEnumerator);
                 }
                 flag = true;
             }

@@ -125,12 +125,12 @@ namespace ListExport
         #endregion
 
         #region ExportWriterBase
-        internal override void WriteItems(IEnumerator columns)
+        internal override void WriteRows(IEnumerator columns)
         {
             UpdateHeaders(columns);
         }
 
-        internal override void WriteDataRow()
+        internal override void WriteFooter()
         {
             Object fieldValue = null;
             try
@@ -294,7 +294,7 @@ namespace ListExport
                 Diagnostics.LogProvider.GetManager().WriteToLog(StringTable.ReadStringAt21622Len28(), StringTable.ReadStringAt18606Len56(), ex.Message);
             }
         }
-        internal override void WriteTextCell(string headerText)
+        internal override void WriteText(string headerText)
         {
             try
             {
@@ -330,13 +330,13 @@ namespace ListExport
         #endregion
 
         #region Rows
-        internal override void EndRow()
+        internal override void Flush()
         {
             try
             {
                 if (Writer != null)
                 {
-                    // This closes the row element opened in WriteDataRow. Rows must be ended one
+                    // This closes the row element opened in WriteFooter. Rows must be ended one
                     // by one and in order, because the writer streams the elements forward only.
                     Writer.WriteEndElement();
                     NextRowIndex++;

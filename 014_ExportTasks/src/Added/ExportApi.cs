@@ -33,7 +33,7 @@ namespace ExportApi
         public override int GetHashCode() => Target.GetHashCode();
     }
 
-    public class ExportHooks : ModelHandle<SPClaimsContext>
+    public partial class ExportHooks : ModelHandle<SPClaimsContext>, ISoapRequestConfigurator
     {
         internal ExportHooks(SPClaimsContext context) : base(context)
         {
@@ -69,7 +69,19 @@ namespace ExportApi
         /// batch.</summary>
         public static void BeforeExecution() => SPClaimsContext.WaitIfThrottled();
 
+        public static void Wziv9Z() => BeforeExecution();
+
+        /// <summary>A finished task, for the steps that have nothing to wait for.</summary>
+        public static Task CompletedTask => Task.CompletedTask;
+
         public SPVersionFamily GetVersionFamily() => Context.Version;
+
+        // The web service proxies (UserGroup, ...) are configured by the signed-in context.
+        void ISoapRequestConfigurator.Configure(System.Web.Services.Protocols.SoapHttpClientProtocol protocol) => ((ISoapRequestConfigurator)Context).Configure(protocol);
+
+        void ISoapRequestConfigurator.Configure(WebRequest request) => ((ISoapRequestConfigurator)Context).Configure(request);
+
+        void ISoapRequestConfigurator.SetCookies(System.Web.Services.Protocols.SoapHttpClientProtocol protocol) => ((ISoapRequestConfigurator)Context).SetCookies(protocol);
 
         public ClientContext CreateClientContext(string url) => Context.CreateClientContext(url);
 
@@ -88,7 +100,7 @@ namespace ExportApi
         }
     }
 
-    public class ExportContext : ModelHandle<SPWebCache>
+    public partial class ExportContext : ModelHandle<SPWebCache>
     {
         internal ExportContext(SPWebCache web) : base(web)
         {
@@ -111,7 +123,32 @@ namespace ExportApi
 
         public string GetName() => Web.Title;
 
+        // The names the site rule (RuleMetadataExporter), the site exporter (ItemExporter4) and the path resolver
+        // read the web by: its id, title, server-relative URL and URL.
+        public Task<string> WebID => Task.FromResult(Web.ID.ToString());
+
+        public Task<string> WebServerRelativeURL => Task.FromResult(Web.ServerRelativeUrl);
+
+        public string __n35486bd99d56c30be7b46863() => Web.Url;
+
+        public Guid __n75d6f53eed260574c386292f() => Web.ID;
+
+        public string BYp5WZ() => Web.Title;
+
+        public string __n3a21fcf66279c01ec0056d00() => Web.ServerRelativeUrl;
+
         public ExportHooks GetHooks() => new ExportHooks(Web.Context);
+
+        /// <summary>Whether the web breaks permission inheritance.</summary>
+        public async Task<bool> HasUniquePermissionsAsync()
+        {
+            using (ClientContext context = Web.Context.CreateClientContext(Web.Url))
+            {
+                context.Load(context.Web, w => w.HasUniqueRoleAssignments);
+                await context.ExecuteQueryAsync();
+                return context.Web.HasUniqueRoleAssignments;
+            }
+        }
 
         /// <summary>The list with this id, read; null when the web has none.</summary>
         public async Task<ExportOptions> GetListByIdAsync(Guid id)
@@ -145,7 +182,7 @@ namespace ExportApi
         }
     }
 
-    public class ExportOptions : ModelHandle<SPListCache>
+    public partial class ExportOptions : ModelHandle<SPListCache>
     {
         internal ExportOptions(SPListCache list) : base(list)
         {
@@ -157,7 +194,24 @@ namespace ExportApi
 
         public Guid GetListId() => List.ID;
 
+        /// <summary>The list's id, which the log entries of the item and folder rules carry.</summary>
+        public Guid GetTaskName() => List.ID;
+
+        public Task<SPListTemplateType> GetListTemplateTypeAsync() => Task.FromResult(List.BaseTemplate);
+
         public string GetTitle() => List.Title;
+
+        public string GetName() => List.Title;
+
+        // The names the site exporter logs a list by: its id and title.
+        public Guid __n75d6f53eed260574c386292f() => List.ID;
+
+        public string __nb04be62f1fc5d5795a5df543() => List.Title;
+
+        public int GetItemCount() => List.ItemCount;
+
+        /// <summary>The size of the list's files in bytes.</summary>
+        public long GetTotalSize() => List.TotalSize();
 
         public SPBaseType GetBaseType() => List.BaseType;
 
@@ -195,6 +249,32 @@ namespace ExportApi
         public string GetTypeName() => Field.FieldType;
 
         public string GetFieldType() => Field.FieldType;
+
+        // The names the metadata writers, resolvers and rules of the other versions read a column by (the same
+        // names as on the 013 remote model's columns): display name, internal name, type name, type kind,
+        // hidden, from the base type, choices, currency locale.
+        public string ytPx1Z() => Field.DisplayName;
+
+        public string d6vDpZ() => Field.InternalName;
+
+        public string __n78998f793778bde12540f073() => Field.FieldType;
+
+        public FieldType vSjSN() => (FieldType)Field.FieldTypeKind;
+
+        public bool __nfe2e98b9a7ccf398a5cfc5b0() => Field.Hidden;
+
+        public bool __n0d854899206c6f0fc274e1f1() => Field.Hidden;
+
+        public bool __n9b0c9453e3f0e04cee73e708() => Field.FromBaseType;
+
+        public List<string> __nc7f9c0771b0438e0da885fae() => Field.Choices;
+
+        public int __n58320fcc81fdd357b1469791() => Field.CurrencyLocaleId;
+
+        public bool IsHidden() => Field.Hidden;
+
+        /// <summary>A column the list's users added (not one of its type's own).</summary>
+        public bool IsCustomField() => Field.IsUserDefined;
     }
 
     public class FieldCellValue : ModelHandle<SPFieldValue>
@@ -236,6 +316,15 @@ namespace ExportApi
     public interface IListItem
     {
         string GetTitle();
+        string GetId();
+        /// <summary>The view's schema (its query and fields).</summary>
+        string GetSchemaXml();
+        Task<List<string>> GetViewFieldsAsync();
+        string GetName();
+        bool IsHidden();
+        bool IsDefault();
+        /// <summary>Reads the view's schema and fields.</summary>
+        Task LoadAsync();
     }
 }
 

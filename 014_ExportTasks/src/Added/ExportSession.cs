@@ -85,6 +85,13 @@ namespace iGdx4
 
         internal abstract void WriteRows(Dictionary<string, Dictionary<string, string>> rows, List<string> columns);
 
+        /// <summary>The rows, as the list exporter's metadata stage writes them.</summary>
+        internal Task WriteRowsAsync(Dictionary<string, Dictionary<string, string>> rows, List<string> columns)
+        {
+            WriteRows(rows, columns);
+            return Task.CompletedTask;
+        }
+
         internal virtual void CloseWriter()
         {
             CloseFile();

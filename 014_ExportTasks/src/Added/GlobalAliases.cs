@@ -2,3 +2,6 @@
 global using RunnerEventSource = App.Core.EventPublisher;
 global using FileMetadataWriter = iGdx4.ExportSession;
 global using MetadataStream = ExcelExport.SpreadsheetWriter2;
+global using FieldKey = ExportApi.ExportContext2;
+global using ListItemInfo = ExportApi.ExportFile;
+global using WebExportContext = ExportApi.ExportContext;

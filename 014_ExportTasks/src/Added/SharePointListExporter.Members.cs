@@ -72,7 +72,7 @@ namespace ExportTasks
         private bool limitFileNameLength;
         private bool limitFolderNameLength;
         private int workerCount;
-        private int totalRowCount;
+        private long totalRowCount;
         private int databaseCounter;
         private string sourceDomain;
         private string logFolderPath;
@@ -82,6 +82,13 @@ namespace ExportTasks
         private ExportCounters counters;
         private TransferStatistics transferStatistics;
         private RunnerEventSource runnerEventSource;
+
+        // The readers of the task's source sheet (OpenSourceReader opens the one for the file type) and the
+        // task-wide item database (CreateDatabaseAsync).
+        private Pa3cjZ.CsvFileReader csvReader;
+        private Pa3cjZ.OpenXmlSheetReader sheetReader;
+        private SqliteWriter itemDatabase;
+        private ThrottleLimiter throttleLimiter;
 
         private DataSet resultDataSet;
         private DataTable resultSummaryTable;

@@ -11,7 +11,7 @@ namespace ExportTasks
     /// Process buffer class
     /// </summary>
     /// <typeparam name="T"></typeparam>
-    internal abstract class BufferedProcessor<T>
+    internal abstract partial class BufferedProcessor<T>
     {
         /// <summary>
         /// save custom properties

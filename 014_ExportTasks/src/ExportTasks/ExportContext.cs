@@ -5,7 +5,7 @@ namespace ExportTasks
 /// <summary>
 /// Holds the data for one export: its title, the SQLite writer and the target being exported.
 /// </summary>
-internal class ExportContext
+internal partial class ExportContext
 {
 internal string title;
 internal SqliteWriter info;

@@ -13,7 +13,7 @@ namespace ExportTasks
         internal long FailedItemCount;
         internal long BytesTotal;
         internal long ElapsedTime;
-        internal long ExportedViewCount;
+        internal long ExportedViews;
         internal long ExportedFolderCount;
         internal long ExportedColumnCount;
         /// <summary>
@@ -26,7 +26,7 @@ namespace ExportTasks
         public long ItemsFailed { get => FailedItemCount; set => FailedItemCount = value; }
         public long BytesWritten { get => BytesTotal; set => BytesTotal = value; }
         public long ElapsedMs { get => ElapsedTime; set => ElapsedTime = value; }
-        public long ViewsExported { get => ExportedViewCount; set => ExportedViewCount = value; }
+        public long ViewsExported { get => ExportedViews; set => ExportedViews = value; }
 
         public long FieldsExported { get => ExportedFieldCount; set => ExportedFieldCount = value; }
         public long StartedAt { get => StartedAtTicks; set => StartedAtTicks = value; }

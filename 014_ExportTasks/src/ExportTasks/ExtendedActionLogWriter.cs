@@ -10,7 +10,7 @@ namespace ExportTasks
     /// <summary>
     /// Writes the extended action log
     /// </summary>
-    internal class ExtendedActionLogWriter
+    internal partial class ExtendedActionLogWriter
     {
         /// <summary>
         /// StreamWriter instance
@@ -149,7 +149,7 @@ namespace ExportTasks
                                 actionResult.ItemType ?? string.Empty,
                                 actionResult.ActionId ?? string.Empty,
                                 actionResult.TotalSize,
-                                actionResult.StartTime ?? string.Empty,
+                                actionResult.StartTime,
                                 actionResult.EndTime ?? string.Empty,
                                 actionResult.Duration ?? string.Empty,
                                 actionResult.UserName ?? string.Empty,

@@ -582,6 +582,11 @@ namespace FileSystem
         }
 
         /// <summary>
+        /// Deletes the specified file (the name the engine calls it by).
+        /// </summary>
+        internal static void TryDeleteFile(string filepath, out string lpError) => DeleteFile(filepath, out lpError);
+
+        /// <summary>
         /// Deletes the specified file.
         /// </summary>
         internal static void DeleteFile(string filepath, out string lpError)

@@ -131,6 +131,9 @@ namespace FileSystem
             }
         }
 
+        /// <summary>Deletes the folder (the name the list exporter calls it by).</summary>
+        internal static void DeleteDirectory(string sPath, bool bRecursive) => DirectoryDelete(sPath, bRecursive);
+
         internal static void DirectoryDelete(string sPath, bool bRecursive)
         {
             // This method uses a different threshold from the others. On the native branch

@@ -29,7 +29,11 @@ namespace Pelvera.SPListX
 		InCompleteByCancellation = ByCancellation,
 		Cancelled = ByCancellation,
 		InCompleteByEvalLimit = ByEvalLimit,
-		Evaluation = ByEvalLimit
+		Evaluation = ByEvalLimit,
+		// The same members under the names that 014's SharePointListExporter returns.
+		Success = Completed,
+		FailedInPreExecution = Failed,
+		CouldntCompleteExecution = ByEvalLimit
 	}
 
 }

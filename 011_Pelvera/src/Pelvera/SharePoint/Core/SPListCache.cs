@@ -482,7 +482,7 @@ namespace Pelvera.SharePoint.Core
         /// Gets the list total size.
         /// </summary>
         /// <returns></returns>
-        internal void TotalSize()
+        internal long TotalSize()
         {
             long TotalSize = 0;
             Task.Run(async () =>
@@ -526,7 +526,8 @@ namespace Pelvera.SharePoint.Core
                 {
                     LogService.ActiveLogWriter.WriteError(Guid.Empty, "SPListCache", "TotalSize", ex.Message);
                 }
-            });
+            }).Wait();
+            return TotalSize;
         }
 
         /// <summary>

@@ -81,7 +81,7 @@ namespace App.Sharepoint.Export
     /// <summary>
     /// Exported Summary
     /// </summary>
-    internal class ExportStatistics
+    internal partial class ExportStatistics
     {
         /// <summary>
         /// The counts are plain fields with no locking, so updates from parallel tasks must be kept
@@ -317,7 +317,7 @@ namespace App.Sharepoint.Export
     /// <summary>
     /// ExportTarget
     /// </summary>
-    internal class ExportTarget
+    internal partial class ExportTarget
     {
         /// <summary>
         /// FolderSettings
@@ -601,7 +601,7 @@ namespace App.Sharepoint.Export
         /// <param name="node">Node.</param>
         /// <param name="xpath">Xpath.</param>
         /// <param name="nodeData">NodeData.</param>
-        public SharePointListStatisticsCalculator(SharePointListExporter exportTask, ExportApi.ExportContext exportHelper, ExportOptions node, string xpath, ExportTarget nodeData)
+        public SharePointListStatisticsCalculator(ExportTasks.SharePointListExporter exportTask, ExportApi.ExportContext exportHelper, ExportOptions node, string xpath, ExportTarget nodeData)
         {
             // title is set twice: first to empty, then to the xpath argument. The xpath value is
             // the one that stays.

@@ -159,6 +159,11 @@ namespace Pelvera.SPListX.Exporting.Model
 
             View,
 
+            // Metadata kinds of 014's exporter: per folder, and one metadata file per version file.
+            Folderdata,
+
+            MaintainEachVersionFiles,
+
             ColumnBased = Column,
 
             ViewBased = View,
@@ -195,7 +200,25 @@ namespace Pelvera.SPListX.Exporting.Model
 
             ExportSelectedColumns = ExportSelected,
 
-            Specified = ExportSelected
+            Specified = ExportSelected,
+
+            // 014's names: None; non-hidden columns; custom and standard columns; columns named in
+            // MetadataColumns; and every column by name (a kind of its own).
+            None = DoNotExport,
+
+            AllDefaultColumn = ExportAll,
+
+            VisibleColumns = ExportAll,
+
+            AllAvailableColumns = ExportAllUserDefined,
+
+            CustomColumns = ExportAllUserDefined,
+
+            CustomDefinedMetadataColumns = ExportSelected,
+
+            SelectedColumns = ExportSelected,
+
+            DefaultColumnsExceptPermission = 4
 
         }
 
@@ -220,6 +243,10 @@ namespace Pelvera.SPListX.Exporting.Model
             XML = 4,
 
             XMLDTD = 5,
+
+            TSV = 6,
+
+            Tab = TSV,
 
             Csv = CSV,
 

@@ -21,7 +21,10 @@ namespace Pelvera.SPListX.Exporting.Model
 
             BrowseFolder,
 
-            ByID
+            ByID,
+
+            // 014's name for the mode whose results come from the task's own items file.
+            FileContents = BrowseMode
 
         }
 

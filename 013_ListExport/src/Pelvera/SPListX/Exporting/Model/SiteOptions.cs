@@ -15,6 +15,10 @@ namespace Pelvera.SPListX.Exporting.Model
             ExportAllSites = 0,
             ExportTopSite = 1,
             ExportAllSubsites = 2,
+            // The same members under the names that 014's SharePointListExporter uses.
+            IncludeSelfWebAndItsDescendentWebs = ExportAllSites,
+            IncludeOnlySelfWeb = ExportTopSite,
+            ExcludeSelfWebAndIncludeOnlyItsDescendentWebs = ExportAllSubsites,
         }
 
         public SiteOptions() { }

@@ -25,6 +25,10 @@ namespace Pelvera.SPListX.Exporting.Model
         [XmlAttribute()]
         public int MaxAllowedFileNameLength;
 
+        /// <summary>Saves web pages (and pages attached to items) as one MHTML file with their resources.</summary>
+        [XmlAttribute()]
+        public bool SaveAsMHT;
+
         /// <summary>
         /// Represents the version type.
         /// </summary>
@@ -197,7 +201,17 @@ namespace Pelvera.SPListX.Exporting.Model
             LatestVersion,
             // The same members under the names the export pages use.
             All = AllVersions,
-            Latest = LatestVersion
+            Latest = LatestVersion,
+            // 014's names: a version range, a date range, major versions only (version id a multiple
+            // of 512), and the current version.
+            RangeOfVersion = SpecificVersions,
+            RangeBasedOnMajorVersion = SpecificVersions,
+            RangeOfDate = SpecificDateVersions,
+            RangeBasedOnModifiedDate = SpecificDateVersions,
+            RangeBasedOnMinorVersion = MajorVersions,
+            CurrentVersionOnly = LatestVersion,
+            OnlyLatestVersion = LatestVersion,
+            ExportLatestVersion = LatestVersion
         }
     }
 
@@ -205,7 +219,7 @@ namespace Pelvera.SPListX.Exporting.Model
     /// Provide the folder options.
     /// </summary>
     [XmlType("FolderOptions", Namespace = "http://schemas.pelvera.com/SPListX/folderoptions/")]
-    public class FolderOptions
+    public partial class FolderOptions
     {
         /// <summary>
         /// Gets or sets the value of MaxAllowedFolderNameLength.
@@ -333,7 +347,8 @@ namespace Pelvera.SPListX.Exporting.Model
             All = ExportAllViews,
             SpecifyViews = ExportSelectedViews,
             SpecifiedView = ExportSelectedViews,
-            Selected = ExportSelectedViews
+            Selected = ExportSelectedViews,
+            SpecificViews = ExportSelectedViews
         }
     }
 }

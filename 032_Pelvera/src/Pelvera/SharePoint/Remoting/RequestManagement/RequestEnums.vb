@@ -70,6 +70,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         MicrosoftOnlineProvider
         FBA
         Holdingpen
+        Sts
     End Enum
 
     Public Enum SPAuthenticationMode
@@ -127,6 +128,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         OnlineMultiFactor
         Online
         OAuth2
+        WebLogin
     End Enum
 
     Public Enum RemoteObjectType

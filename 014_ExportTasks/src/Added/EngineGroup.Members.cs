@@ -1,0 +1,222 @@
+// Members of the engine group (ExportTasks.SharePointListExporter and the workers, walkers and jobs around it) that
+// their files use and none declares (missing from the first commit). The files name the engine's queues and
+// tables under the names of their own versions; each name here hands on to the one the engine builds:
+//   cru, MetadataRunner          -> the metadata handler (MetadataExporter jobs)
+//   cry, ExportRunner            -> the service worker (targets still to resolve; it then posts to both queues)
+//   PrimaryQueue                 -> the export worker (ProcessQueueItemAsync)
+//   crx, SecondaryQueue          -> the record processor (resolved targets that are only counted)
+//   csa/csb/csc/csd/shqTH/cse    -> the metadata data set and its list, column, flag, view and extra tables
+//   csf/slvhnZ/PMp4rZ            -> the result data set and its summary and list tables
+//   unHF7Z                       -> the activity folder; csg -> CanContinue; crq -> the run's account
+// This file joins the build together with the engine group (see the csproj).
+using System;
+using System.Collections.Concurrent;
+using System.Data;
+
+namespace ExportTasks
+{
+    public partial class SharePointListExporter
+    {
+        internal int BufferCapacity => workerCount;
+
+        internal BufferedExportHandler cru => exportHandler;
+
+        internal BufferedExportHandler MetadataRunner => exportHandler;
+
+        internal ServiceDataWorker cry => serviceWorker;
+
+        internal ServiceDataWorker ExportRunner => serviceWorker;
+
+        internal BufferedExportWorker PrimaryQueue => exportWorker;
+
+        internal RecordBufferProcessor crx => recordProcessor;
+
+        internal RecordBufferProcessor SecondaryQueue => recordProcessor;
+
+        internal DataSet csa => metadataDataSet;
+
+        internal DataTable csb => listMetadataTable;
+
+        internal DataTable csc => columnMetadataTable;
+
+        internal DataTable csd => flagMetadataTable;
+
+        internal DataTable shqTH => viewMetadataTable;
+
+        internal DataTable cse => extraMetadataTable;
+
+        internal DataSet csf => resultDataSet;
+
+        internal DataTable slvhnZ => resultSummaryTable;
+
+        internal DataTable PMp4rZ => resultListTable;
+
+        internal string crq => sourceDomain;
+
+        internal bool csg => CanContinue;
+
+        internal static string unHF7Z => ActivityFolder;
+
+        // The names ItemExporter6 uses: the per-row caches, the open metadata files by list and their final paths,
+        // whether the run goes on, the statistics log, the per-site recorder, and the folder of files in progress.
+        internal ConcurrentDictionary<int, ResolutionCaches> ResolutionCachesByIndex => pageCaches;
+
+        internal ConcurrentDictionary<string, iGdx4.ExportSession> MetadataFilesByKey => openSessions;
+
+        internal ConcurrentDictionary<string, string> MetadataFilePaths => sourceSiteUrlToProxySiteUrl;
+
+        internal bool IsRunning => CanContinue;
+
+        internal ExtendedActionLogWriter StatisticsWriter => extendedLog;
+
+        internal ActionProcessor ListRecorder => actionProcessor;
+
+        internal static string TempFolder => ExportDataFolder;
+
+        internal ExportCounters Counters => counters;
+
+        // The names the site exporter (ItemExporter4) uses: whether the run may go on, whether it was cancelled,
+        // the outcome, the per-row caches and the statistics log.
+        internal bool csh => CanProceed;
+
+        internal bool csi => IsCancelled;
+
+        internal ExportResult ack
+        {
+            get { return Result; }
+            set { Result = value; }
+        }
+
+        internal ConcurrentDictionary<int, ResolutionCaches> t9ouSZ => pageCaches;
+
+        internal ExtendedActionLogWriter a05Z4Z => extendedLog;
+    }
+
+    public abstract partial class ServerConnectionBase
+    {
+        private protected ExtendedActionLogWriter extendedLog;
+    }
+
+    internal partial class ItemExporter6
+    {
+        private readonly SharePointListExporter exporter;
+
+        private readonly ExportApi.ExportOptions sourceList;
+
+        private readonly ExportApi.IListItem listItem;
+
+        private readonly ExportApi.ExportHooks siteContext;
+    }
+
+    internal partial class ExtendedActionLogWriter
+    {
+        internal void Write(App.Sharepoint.Export.ExportStatistics entry) => WriteAction(entry);
+
+        internal void ph(App.Sharepoint.Export.ExportStatistics entry) => WriteAction(entry);
+    }
+
+    internal partial class ViewExporter
+    {
+        private readonly SharePointListExporter exporter;
+
+        private readonly ExportApi.ExportOptions source;
+    }
+
+    internal partial class BufferedExportWorker
+    {
+        private readonly SharePointListExporter ExportContext;
+    }
+
+    internal partial class ServiceDataWorker
+    {
+        private readonly SharePointListExporter listExporter;
+    }
+
+    internal partial class ExportJob
+    {
+        private readonly SharePointListExporter xb;
+    }
+
+    internal partial class ExportContext
+    {
+        /// <summary>The list, as the export worker's log line reads it.</summary>
+        internal ExportApi.ExportOptions Item
+        {
+            get { return list; }
+            set { list = value; }
+        }
+    }
+
+    internal partial class MetadataExporter
+    {
+        private readonly SharePointListExporter yd;
+
+        private readonly ExportApi.ExportOptions drDtpZ;
+    }
+}
+
+namespace App.Sharepoint.Export
+{
+    internal partial class SharePointListExporter
+    {
+        private readonly ExportTasks.SharePointListExporter ahx;
+
+        private readonly ExportApi.ExportOptions drDtpZ;
+    }
+
+    internal partial class SharePointListStatisticsCalculator
+    {
+        private readonly ExportTasks.SharePointListExporter exportTask;
+
+        private readonly ExportApi.ExportOptions exportOptions;
+    }
+
+    /// <summary>
+    /// The extended action log (ExtendedActionLogWriter) reads a statistics entry under the names of its own version;
+    /// the entries' writers (the engine, the site exporter, the session mover) fill the same columns under these:
+    /// source URL = ListTitle, its name = ListUrl, destination = SiteTitle, parent URL = OutputFolder, result =
+    /// Revision, remarks = Owner, status text = ListDescription, kind = Category, action id = ContentType.
+    /// </summary>
+    internal partial class ExportStatistics
+    {
+        internal DateTime ActionTime => StartTime;
+
+        internal int SourceIndex => Level;
+
+        internal string SourceAbsoluteUrl => ListTitle;
+
+        internal string SourceBaseUrl => ListUrl;
+
+        internal int FileCount;
+
+        internal int VersionCount;
+
+        internal int ExportedCount;
+
+        internal int FailedCount => FileErrorCount;
+
+        internal string Destination => SiteTitle;
+
+        internal string ParentUrl => OutputFolder;
+
+        internal int Result => Revision;
+
+        internal string Remarks => Owner;
+
+        internal string ResolutionTip => ListDescription;
+
+        internal string ItemType => Category;
+
+        internal string ActionId => ContentType;
+
+        internal long TotalSize => TotalBytes;
+
+        internal string EndTime;
+
+        internal string Duration;
+
+        internal string UserName => Author;
+
+        internal string Comments => Notes;
+    }
+}
