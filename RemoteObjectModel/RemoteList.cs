@@ -27,6 +27,27 @@ namespace __n9571a7e38acef1757c493517
             get { return _list; }
         }
 
+        // The 032 list's own properties, under the names 018's TaskRunnerCore reads them (it holds this class as IXPlicaList).
+        public SPWeb ParentWeb => _list.ParentWeb;
+        public string Title => _list.Title;
+        public int Version => _list.Version;
+        public int Locale => _list.Locale;
+        public int BaseType => _list.BaseType;
+        public bool EnableVersioning => _list.EnableVersioning;
+        public bool EnableModeration => _list.EnableModeration;
+        public Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager RequestManager => _list.RequestManager;
+        public bool EnableMinorVersions => _list.EnableMinorVersion;
+        public int BaseTemplate => _list.ServerTemplate;
+        public string GetTitle() => _list.Title;
+        public string GetListTitle() => _list.Title;
+        public Guid GetId() => _list.ID;
+        public Guid GetListGuid() => _list.ID;
+        public Guid GetListID() => _list.ID;
+        public int GetBaseTemplate() => _list.ServerTemplate;
+        public int GetBaseType() => _list.BaseType;
+        public int GetItemCount() => _list.ItemCount;
+        public string GetDefaultViewUrl() => _list.DefaultViewUrl;
+
         /// <summary>The list's fields, read once from the server.</summary>
         public RemoteFieldCollection __nec6e1c77fb34b500939e1aa0()
         {

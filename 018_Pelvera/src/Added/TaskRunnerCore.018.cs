@@ -11,18 +11,6 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     public partial class TaskRunnerCore
     {
-        /// <summary>Final state of an export run.</summary>
-        private enum ExportResult
-        {
-            Incomplete,
-            Complete,
-            InCompleteByEvalLimit,
-            InCompleteByCancellation,
-            CouldntContinue,
-            CompleteWithNonfatalErrors,
-            TaskNotStarted
-        }
-
         #region Constructors (as parts 039 and 042 call them)
 
         public TaskRunnerCore()

@@ -8,6 +8,45 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         event EventHandler<TaskRunnerProgressEventArgs> ProgressChanged;
 
         void OnTaskRunnerProgressChange(string taskName, string message, string destinationUrl, int currentProgress, int compoundProgress);
+
+        /// <summary>Raised by OnTaskRunnerMarquee: true when the progress is unknown (a marquee bar), false for blocks.</summary>
+        event EventHandler<bool> ProgressModeChanged;
+
+        /// <summary>Raised by OnTaskRunnerStatusUpdate with the runner's current action.</summary>
+        event EventHandler<TaskRunnerStatusEventArgs> StatusUpdated;
+
+        /// <summary>Raised by OnTaskRunnerCancel when the run is being cancelled.</summary>
+        event EventHandler<bool> Cancelled;
+
+        void OnTaskRunnerMarquee(bool isMarquee);
+
+        void OnTaskRunnerStatusUpdate(string status, int index, string source, string destination, string item, string version, string remarks, int state);
+
+        void OnTaskRunnerCancel(bool isCompleted);
+    }
+
+    public class TaskRunnerStatusEventArgs : EventArgs
+    {
+        public TaskRunnerStatusEventArgs(string status, int index, string source, string destination, string item, string version, string remarks, int state)
+        {
+            Status = status;
+            Index = index;
+            Source = source;
+            Destination = destination;
+            Item = item;
+            Version = version;
+            Remarks = remarks;
+            State = state;
+        }
+
+        public string Status { get; }
+        public int Index { get; }
+        public string Source { get; }
+        public string Destination { get; }
+        public string Item { get; }
+        public string Version { get; }
+        public string Remarks { get; }
+        public int State { get; }
     }
 
     public class TaskRunnerProgressEventArgs : EventArgs
@@ -35,6 +74,25 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public void OnTaskRunnerProgressChange(string taskName, string message, string destinationUrl, int currentProgress, int compoundProgress)
         {
             ProgressChanged?.Invoke(this, new TaskRunnerProgressEventArgs(taskName, message, destinationUrl, currentProgress, compoundProgress));
+        }
+
+        public event EventHandler<bool> ProgressModeChanged;
+        public event EventHandler<TaskRunnerStatusEventArgs> StatusUpdated;
+        public event EventHandler<bool> Cancelled;
+
+        public void OnTaskRunnerMarquee(bool isMarquee)
+        {
+            ProgressModeChanged?.Invoke(this, isMarquee);
+        }
+
+        public void OnTaskRunnerStatusUpdate(string status, int index, string source, string destination, string item, string version, string remarks, int state)
+        {
+            StatusUpdated?.Invoke(this, new TaskRunnerStatusEventArgs(status, index, source, destination, item, version, remarks, state));
+        }
+
+        public void OnTaskRunnerCancel(bool isCompleted)
+        {
+            Cancelled?.Invoke(this, isCompleted);
         }
     }
 

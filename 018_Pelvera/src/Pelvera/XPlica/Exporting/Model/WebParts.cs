@@ -202,7 +202,7 @@ namespace Pelvera.XPlica.Exporting.Model
 	}
 
 	[XmlType("ItemRuleSettings", Namespace="http://schemas.pelvera.com/xplica2010/metadatarulesettings/")]
-	public class ItemRuleSettings
+	public class ItemRuleSettings : MigrationRuleSettings
 	{
 		[ XmlAttribute() ]
 		public bool ApplyMigrationCondition;
@@ -215,7 +215,7 @@ namespace Pelvera.XPlica.Exporting.Model
 	}
 	
 	[XmlType("FolderRuleSettings", Namespace="http://schemas.pelvera.com/xplica2010/metadatarulesettings/")]
-	public class FolderRuleSettings
+	public class FolderRuleSettings : MigrationRuleSettings
 	{
 		[ XmlAttribute() ]
 		public bool ApplyMigrationCondition;
@@ -232,7 +232,7 @@ namespace Pelvera.XPlica.Exporting.Model
 	/// FolderRuleSettings share another; the XmlType names keep them apart.
 	/// </summary>
 	[XmlType("ListRuleSettings", Namespace="http://schemas.pelvera.com/xplica2010/listrulesettings/")]
-	public class ListRuleSettings
+	public class ListRuleSettings : MigrationRuleSettings
 	{
 		[ XmlAttribute() ]
 		public bool ApplyMigrationCondition;
@@ -245,7 +245,7 @@ namespace Pelvera.XPlica.Exporting.Model
 	}
 
 	[XmlType("WebRuleSettings", Namespace="http://schemas.pelvera.com/xplica2010/listrulesettings/")]
-	public class WebRuleSettings
+	public class WebRuleSettings : MigrationRuleSettings
 	{
 		[ XmlAttribute() ]
 		public bool ApplyMigrationCondition;

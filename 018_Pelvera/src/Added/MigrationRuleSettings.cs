@@ -1,0 +1,7 @@
+// The common type of the four rule settings (web, list, folder, item) under which TaskRunnerCore15 holds them.
+namespace Pelvera.XPlica.Exporting.Model
+{
+    public abstract class MigrationRuleSettings
+    {
+    }
+}

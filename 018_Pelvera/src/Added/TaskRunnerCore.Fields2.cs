@@ -1,0 +1,50 @@
+// More fields of TaskRunnerCore that its partial files use and no file of the first commit declares, typed from their
+// uses once TaskRunnerCore.62 (the engine's enums, WebPartManager, SelfLookupHandler) and the XPlicaListManagement12
+// proxy types are in the build. _eventSource is the event source that TaskRunnerCore.64 keeps as taskRunnerEventSource;
+// UpdateRunnerUI is the three-argument form the partials call.
+using System;
+using System.Collections.Generic;
+using System.Data;
+using Pelvera.XPlica.Exporting.XPlicaListManagement12;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    public partial class TaskRunnerCore
+    {
+        // The run's current source and destination lists (IXPlicaList: see the project file).
+        private IXPlicaList _sourceList;
+        private IXPlicaList _destinationList;
+        private DataRow _metadataRuleRow;
+        private int _index;
+        private ExportResult _exportResult = ExportResult.TaskNotStarted;
+        private Dictionary<Guid, List<string>> _workflowInstances2013;
+        private List<WebPartManager> _webPartDetails = new List<WebPartManager>();
+        private List<WebPartManager> _filePageWebparts = new List<WebPartManager>();
+        private List<WebPartManager> _rootPageWebparts = new List<WebPartManager>();
+        private List<WebPartManager> _formPageWebparts = new List<WebPartManager>();
+        private List<SelfLookupHandler> _selfLookupHandler = new List<SelfLookupHandler>();
+        private Dictionary<string, SPGlobalAudience> _globalAudiences;
+        private DataRow[] _defaultReferenceValues;
+        private DataTable _referenceSettingsTable;
+        private int _previousActionResult;
+        private string _referenceColumnRemarks = string.Empty;
+        private string _siteRelativeDestiantionPath = string.Empty;
+        private string _folderTitle = string.Empty;
+        private int _entryWebsCount;
+        private double _overallProgressIndex;
+
+        private ITaskRunnerEventSource _eventSource
+        {
+            get { return this.taskRunnerEventSource; }
+        }
+
+        /// <summary>
+        /// The form of UpdateRunnerUI that the partials call with the index of the entry in work (TaskRunnerCore.60
+        /// holds the form without it, which reports index 0).
+        /// </summary>
+        public void UpdateRunnerUI(string status, int index, UIUpdateState state)
+        {
+            this._eventSource.OnTaskRunnerStatusUpdate(status, index, "", "", "", "", "", (int)state);
+        }
+    }
+}
