@@ -63,7 +63,6 @@ namespace Pelvera.Dockit.Common { }
 namespace Pelvera.Dockit.Configuration { }
 namespace Pelvera.Dockit.ExportingEssential { }
 namespace Pelvera.Dockit.Importing.BO { }
-namespace Pelvera.Dockit.Importing.CharacterMapping { }
 namespace Pelvera.Dockit.Importing.Common { }
 namespace Pelvera.Dockit.Importing.Configuration { }
 namespace Pelvera.Dockit.Importing.ConsoleApplication { }

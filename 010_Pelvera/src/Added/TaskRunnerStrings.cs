@@ -854,9 +854,28 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     }
     public static partial class StringResource
     {
+        public const string ApplicationName = nameof(ApplicationName);
+        public const string CanAllowPrepareMetadata = nameof(CanAllowPrepareMetadata);
+        public const string CanAllowPrepareMetadataLongPathError = nameof(CanAllowPrepareMetadataLongPathError);
+        public const string ConvertGEFileError = nameof(ConvertGEFileError);
+        public const string DescendantAndCurrentFolders = nameof(DescendantAndCurrentFolders);
+        public const string DescendantFolderOnly = nameof(DescendantFolderOnly);
         public const string DestinationUrlColumnName = nameof(DestinationUrlColumnName);
+        public const string DestinationUrlEmptied = nameof(DestinationUrlEmptied);
         public const string EmptyString = nameof(EmptyString);
+        public const string ExceptionMessage = nameof(ExceptionMessage);
+        public const string FolderNewPathHandlingError = nameof(FolderNewPathHandlingError);
+        public const string GoogleEarthIDConversionError = nameof(GoogleEarthIDConversionError);
+        public const string GoogleEarthId = nameof(GoogleEarthId);
+        public const string HyphenWithSpace = nameof(HyphenWithSpace);
+        public const string InitializeConvertIDError = nameof(InitializeConvertIDError);
+        public const string InvalidatefolderName = nameof(InvalidatefolderName);
+        public const string LongPath = nameof(LongPath);
+        public const string ParentDirectory = nameof(ParentDirectory);
+        public const string RetriveFolderTraversal = nameof(RetriveFolderTraversal);
         public const string SourcePathColumnName = nameof(SourcePathColumnName);
+        public const string SourceRetrieval = nameof(SourceRetrieval);
+        public const string TaskSourceRetrieval = nameof(TaskSourceRetrieval);
         public const string TrueString = nameof(TrueString);
         public const string ZeroString = nameof(ZeroString);
     }

@@ -89,6 +89,23 @@ namespace Pelvera.DocKIT
             TaskRunnerStatusUpdate?.Invoke(this, new TaskRunnerStatusUpdateEventArgs(actionName, sourceText, destinationText, percentageCompleted, overallPercentageCompleted));
         }
 
+        // The forms in which the runners report their counts with the status (010 TaskRunner.26, 018 TaskRunnerCore) and
+        // the move dialog its end (027 MoveItemsDialog); the listeners read the action and the overall progress.
+        public void OnTaskRunnerStatusUpdate(string status, int overallPercentageCompleted, string sourceText, string destinationText, string success, string errors, string ignored, int state)
+        {
+            OnTaskRunnerStatusUpdate(status, sourceText, destinationText, 0, overallPercentageCompleted);
+        }
+
+        public void OnTaskRunnerStatusUpdate(string status, int overallPercentageCompleted, string sourceText, string destinationText, string success, string errors, string ignored, string totalSites, string processedSites, int state)
+        {
+            OnTaskRunnerStatusUpdate(status, sourceText, destinationText, 0, overallPercentageCompleted);
+        }
+
+        public void OnTaskRunnerStatusUpdate(string actionName, string sourceText, string destinationText, int percentageCompleted, int overallPercentageCompleted, string success, string errors, string ignored, string state)
+        {
+            OnTaskRunnerStatusUpdate(actionName, sourceText, destinationText, percentageCompleted, overallPercentageCompleted);
+        }
+
         public void OnTaskRunnerCancel(bool canAllowCancel)
         {
             TaskRunnerCancel?.Invoke(this, canAllowCancel);

@@ -692,6 +692,8 @@ namespace Pelvera.Dockit.Importing.Model
         public void getItemsToImport()
         {
             m_ItemsToImport = new ItemsToImport(this.TaskType);
+            // The task reads its item file page by page (TaskSettings.Reader).
+            m_ItemsToImport.PagewiseReader = this as IReadPage;
             switch (TaskType)
             {
                 case TaskTypes.SharepointOnlineExport:

@@ -4,9 +4,9 @@ namespace Pelvera.Dockit.Importing.Model
     /// What the runner (TaskRunner) and the wizard's rule and column-mapping pages (027 FilterConditionsPage,
     /// ColumnMappingPage) read from a task beyond OldTaskSettings: the file rule settings as Rule and the folder
     /// rule settings, which OldTaskSettings keeps under Rule, as FolderRule; the content types given to documents
-    /// and to folders; the content source a run reads; the name of the settings file a run copies; and the
-    /// re-import activity files chosen by the re-import filter. The rule and content-type tables are saved and
-    /// read with the task.
+    /// and to folders; the permission mapping choices; the content source a run reads; the name of the settings file
+    /// a run copies; and the re-import activity files chosen by the re-import filter. The rule, content-type and
+    /// permission tables are saved and read with the task.
     /// </summary>
     public partial class TaskSettings
     {
@@ -17,6 +17,7 @@ namespace Pelvera.Dockit.Importing.Model
         private readonly MetadataRuleSettings _fileRule = new MetadataRuleSettings();
         private readonly DocumentContentType _documentContentType = new DocumentContentType();
         private readonly FolderContentType _folderContentType = new FolderContentType();
+        private readonly PermissionsMappingOptions _permissionsMappingOptions = new PermissionsMappingOptions();
 
         /// <summary>The file rules: which files are imported and which metadata they get.</summary>
         public new MetadataRuleSettings Rule
@@ -38,6 +39,12 @@ namespace Pelvera.Dockit.Importing.Model
         public FolderContentType FolderContentType
         {
             get { return _folderContentType; }
+        }
+
+        /// <summary>How the source permissions are carried over (the wizard's permission pages, the runner's permission steps).</summary>
+        public PermissionsMappingOptions PermissionsMappingOptions
+        {
+            get { return _permissionsMappingOptions; }
         }
 
         /// <summary>
@@ -64,6 +71,7 @@ namespace Pelvera.Dockit.Importing.Model
             Dataset.Tables.Add(_fileRule.Rules.Table);
             Dataset.Tables.Add(_documentContentType.Table);
             Dataset.Tables.Add(_folderContentType.Table);
+            Dataset.Tables.Add(_permissionsMappingOptions.Table);
         }
     }
 }

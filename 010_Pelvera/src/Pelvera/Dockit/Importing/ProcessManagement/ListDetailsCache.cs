@@ -8,6 +8,7 @@ using Pelvera.Dockit.Importing.Model;
 using Pelvera.Windows.Application.Logging;
 using System.Collections.Specialized;
 using System.Globalization;
+using Pelvera.SharePoint.Lists;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
@@ -18,7 +19,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         List<string> _defaultFields;
         List<string> _unavailableFields;
         List<string> _taxonomyHiddenNoteFields;
-        MappingMetadata _metadata;
+        Metadata _metadata;
         MappingSettings _mappingsettings;
         Dictionary<ListField, string> _managedMetadataFieldCollection = new Dictionary<ListField, string>();
 
@@ -30,7 +31,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// processed. A failure outside the per-field handlers records Error for both library
         /// activities and is rethrown.
         /// </summary>
-        public ListDetailsCache(List list, List<DataColumn> dataTableColumns, MappingMetadata metadata, MappingSettings mappingsettings, string verifysystemdateUpdate, string verifysystemuserUpdate)
+        public ListDetailsCache(List list, List<DataColumn> dataTableColumns, Metadata metadata, MappingSettings mappingsettings, string verifysystemdateUpdate, string verifysystemuserUpdate)
         {
             
             bool isError = false;
@@ -70,7 +71,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 {
                    //adding metadata fields in validfields
 
-                    if (_metadata.ColumnMappingOptions == ImportColumnMappingOptions.MapAutomatically)
+                    if (_metadata.ColumnMappingOptions == ColumnMappingOptions.UseDefault)
                     {
                         // With automatic mapping, only the non-selected metadata option matches
                         // fields to spreadsheet columns. With ImportSelected, fields are only
@@ -840,7 +841,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 // after that column, ignoring case. If one field is named in two settings, it is
                 // added twice, which Contains handles without trouble.
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FileCreatedDateOptions ==
-                    MetadataSystemDateUpdateOptions.UpdateWithColumnValue)
+                    SystemDateUpdateOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -852,7 +853,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
 
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FileModifiedDateOptions ==
-                    MetadataSystemDateUpdateOptions.UpdateWithColumnValue)
+                    SystemDateUpdateOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -865,7 +866,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 
 
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FolderCreatedDateOptions ==
-                    MetadataSystemDateUpdateOptions.UpdateWithColumnValue)
+                    SystemDateUpdateOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -877,7 +878,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
 
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FolderModifiedDateOptions ==
-                    MetadataSystemDateUpdateOptions.UpdateWithColumnValue)
+                    SystemDateUpdateOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -889,7 +890,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
 
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FolderCreatedByOptions ==
-                    MetadataSystemUserUpdateOptions.UpdateWithColumnValue)
+                    SystemUserUpdateOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -901,7 +902,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
 
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FolderModifiedByOptions ==
-                    MetadataSystemUserUpdateOptions.UpdateWithColumnValue)
+                    SystemUserUpdateOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -913,7 +914,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
 
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FileCreatedByOptions ==
-                    MetadataSystemUserUpdateOptions.UpdateWithColumnValue)
+                    SystemUserUpdateOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -925,7 +926,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
 
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FileModifiedByOptions ==
-                    MetadataSystemUserUpdateOptions.UpdateWithColumnValue)
+                    SystemUserUpdateOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -937,7 +938,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
 
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FileContentTypeOption ==
-                    MetadataContentTypeOptions.ColumnValue)
+                    ContentTypeOptions.FromMetadata)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -949,7 +950,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
 
                 if (_mappingsettings != null && _mappingsettings.MetadataSettings.FolderContentTypeOption ==
-                    MetadataContentTypeOptions.ColumnValue)
+                    ContentTypeOptions.FromMetadata)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -963,7 +964,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 // In the mixed approval mode, both the status column and the comment column are
                 // skipped, because their values drive approval rather than being written as
                 // ordinary metadata.
-                if (_mappingsettings != null && _mappingsettings.MetadataSettings.FileContentApprovalStatus == MetadataContentApprovalStatusOptions.Mix)
+                if (_mappingsettings != null && _mappingsettings.MetadataSettings.FileContentApprovalStatus == ContentApprovalStatusOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {
@@ -978,7 +979,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
                 }
 
-                if (_mappingsettings != null && _mappingsettings.MetadataSettings.FolderContentApprovalStatus == MetadataContentApprovalStatusOptions.Mix)
+                if (_mappingsettings != null && _mappingsettings.MetadataSettings.FolderContentApprovalStatus == ContentApprovalStatusOptions.MetadataFileColumn)
                 {
                     foreach (ListField field in _list.Fields)
                     {

@@ -14,7 +14,6 @@ using Pelvera.DMS.Controls;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.SharePoint;
 using Pelvera.SharePoint.Configuration;
-using Pelvera.Dockit.Importing.CharacterMapping;
 using Microsoft.SharePoint.Client;
 using Pelvera.SharePoint.Lists;
 using Pelvera.Dockit.SPWorker.Worker;

@@ -683,7 +683,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         {
                             if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
                             {
-                                string FileExtention = Path.GetExtension(physicalPath);
+                                string FileExtention = System.IO.Path.GetExtension(physicalPath);
 
                                 //To Remove "." (Extention without . )
                                 FileExtention = FileExtention.StartsWith(GeneralConstants.SpecialCharacters.Dot) ? FileExtention.Remove(0, 1) : FileExtention;

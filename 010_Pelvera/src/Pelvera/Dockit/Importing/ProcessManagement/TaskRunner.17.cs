@@ -295,9 +295,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         bool isForContentType = false;
                         // Any column mapping, any system user, date or approval override, or any
                         // document or folder content type counts as needing metadata preparation.
-                        if (_mappingSettings != null && (_mappingSettings.ColumnMapping.Columns.Count > 0 || _mappingSettings.MetadataSettings.FileCreatedByOptions != MetadataSystemUserUpdateOptions.None ||
-                            _mappingSettings.MetadataSettings.FileModifiedByOptions != MetadataSystemUserUpdateOptions.None || _mappingSettings.MetadataSettings.FileCreatedDateOptions != MetadataSystemDateUpdateOptions.None
-                            || _mappingSettings.MetadataSettings.FileModifiedDateOptions != MetadataSystemDateUpdateOptions.None || _mappingSettings.MetadataSettings.FileContentApprovalStatus != MetadataContentApprovalStatusOptions.None) ||
+                        if (_mappingSettings != null && (_mappingSettings.ColumnMapping.Columns.Count > 0 || _mappingSettings.MetadataSettings.FileCreatedByOptions != SystemUserUpdateOptions.None ||
+                            _mappingSettings.MetadataSettings.FileModifiedByOptions != SystemUserUpdateOptions.None || _mappingSettings.MetadataSettings.FileCreatedDateOptions != SystemDateUpdateOptions.None
+                            || _mappingSettings.MetadataSettings.FileModifiedDateOptions != SystemDateUpdateOptions.None || _mappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.None) ||
                             (_taskSettings.DocumentContentType != null && !string.IsNullOrEmpty(_taskSettings.DocumentContentType.Source)
                                  || (_taskSettings.FolderContentType != null && !string.IsNullOrEmpty(_taskSettings.FolderContentType.Source))))
                         {

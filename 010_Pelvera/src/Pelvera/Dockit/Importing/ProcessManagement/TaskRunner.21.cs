@@ -39,8 +39,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         {
             _taskName = taskName;
             // The default is a failure, so any exception that escapes before the result mapping
-            // still reports FailedDueToOtherErrors.
-            RunTaskResult returnValue = RunTaskResult.FailedDueToOtherErrors;
+            // still reports Failed.
+            RunTaskResult returnValue = RunTaskResult.Failed;
             try
             {
                 // The marquee and status updates are sent before any settings are loaded, so the
@@ -489,20 +489,20 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 #endregion
                 #region Update TaskDetails Cancel and TaskResult Cancelled
                 // This maps ExportResult to RunTaskResult one to one, except that CouldntContinue
-                // and Failed both become FailedDueToOtherErrors. Any value not listed leaves
-                // returnValue at its FailedDueToOtherErrors default.
+                // and Failed both become Failed. Any value not listed leaves
+                // returnValue at its Failed default.
                 if (_exportResult == TaskRunner.ExportResult.Complete)
                     returnValue = RunTaskResult.Completed;
                 else if (_exportResult == TaskRunner.ExportResult.CouldntContinue || _exportResult == TaskRunner.ExportResult.Failed)
-                    returnValue = RunTaskResult.FailedDueToOtherErrors;
+                    returnValue = RunTaskResult.Failed;
                 else if (_exportResult == TaskRunner.ExportResult.InCompleteByEvalLimit)
-                    returnValue = RunTaskResult.InCompleteByEvalLimit;
+                    returnValue = RunTaskResult.ByEvalLimit;
                 else if (_exportResult == TaskRunner.ExportResult.InCompleteByCancellation)
-                    returnValue = RunTaskResult.InCompleteByCancellation;
+                    returnValue = RunTaskResult.ByCancellation;
                 else if (_exportResult == TaskRunner.ExportResult.CompletedWithWarnings)
                     returnValue = RunTaskResult.CompletedWithWarnings;
                 else if (_exportResult == TaskRunner.ExportResult.TaskNotStarted)
-                    returnValue = RunTaskResult.TaskNotStarted;
+                    returnValue = RunTaskResult.FailedBeforeStart;
                 #endregion
             }
             catch (Exception ex)
@@ -516,20 +516,20 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 // Processed files are moved only for task types other than these two. For the
                 // rest, the move happens only for Completed, CompletedWithWarnings or
-                // FailedDueToOtherErrors. Cancelled, evaluation-limited and not-started runs leave
+                // Failed. Cancelled, evaluation-limited and not-started runs leave
                 // their files where they are.
                 if (_taskType != CommonLibrary.Text.SHAREPOINT_PERMISSIONS_TO_XPLICA && _taskType != CommonLibrary.Text.XPLICA_HISTORY_TO_SHAREPOINT)
                 {
-                    if((returnValue == RunTaskResult.Completed || returnValue == RunTaskResult.FailedDueToOtherErrors || returnValue == RunTaskResult.CompletedWithWarnings))
+                    if((returnValue == RunTaskResult.Completed || returnValue == RunTaskResult.Failed || returnValue == RunTaskResult.CompletedWithWarnings))
                     {
                         MoveProcessResult result = MoveProcess();
                         // A failed destination move downgrades even a completed run to
-                        // FailedDueToOtherErrors. The original status is logged first so that it
+                        // Failed. The original status is logged first so that it
                         // is not lost.
                         if (result == MoveProcessResult.DestinationMoveFailed)
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(CommonLibrary.Text.ERROR_LOG_CAPTION, CommonLibrary.Text.TASK_RESULT_UC, "MoveProcess failed,Actual task status was ", returnValue.ToString());
-                            returnValue = RunTaskResult.FailedDueToOtherErrors;                            
+                            returnValue = RunTaskResult.Failed;                            
                         }
                     }
                 }

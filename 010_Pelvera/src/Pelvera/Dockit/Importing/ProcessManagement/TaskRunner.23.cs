@@ -145,7 +145,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     (_mappingSettings.MetadataSettings.FileModifiedByOptions == 0 &&
                     (_mappingSettings.MetadataSettings.FileCreatedDateOptions == 0 &&
                     (_mappingSettings.MetadataSettings.FileModifiedDateOptions == 0 &&
-                    (_mappingSettings.MetadataSettings.FileContentApprovalStatus == MetadataContentApprovalStatusOptions.NoChange)))))) &&
+                    (_mappingSettings.MetadataSettings.FileContentApprovalStatus == ContentApprovalStatusOptions.DoNotUpdate)))))) &&
                     (_taskSettings.DocumentContentType == null || string.IsNullOrEmpty(_taskSettings.DocumentContentType.Source)) &&
                     (_taskSettings.FolderContentType == null || string.IsNullOrEmpty(_taskSettings.FolderContentType.Source)))
                 {

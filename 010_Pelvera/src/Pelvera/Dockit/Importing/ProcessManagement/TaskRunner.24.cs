@@ -13,6 +13,7 @@ using Pelvera.Windows.Application.Usage;
 using Pelvera.Windows.Application.Customization;
 using Pelvera.Windows.Application.Security;
 using Pelvera.Windows.Application.Text;
+using StringFormat = Pelvera.Windows.Application.Text.StringFormat;
 using Pelvera.Windows.FileSystem;
 
 using Pelvera.Dockit.Importing.Model;

@@ -16,6 +16,7 @@ using Pelvera.DMS;
 using Pelvera.DMS.Controls;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.SharePoint.Remoting;
+using Pelvera.SharePoint.Lists;
 using Pelvera.XPlica.Exporting;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using Pelvera.XPlica.Exporting.SOM;

@@ -292,7 +292,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                                     && _mappingSettings.MetadataSettings.FileModifiedByOptions == MetadataSystemUserUpdateOptions.Default
                                                     && _mappingSettings.MetadataSettings.FileCreatedDateOptions == MetadataSystemDateUpdateOptions.Default
                                                     && _mappingSettings.MetadataSettings.FileModifiedDateOptions == MetadataSystemDateUpdateOptions.Default
-                                                    && _mappingSettings.MetadataSettings.FileContentApprovalStatus == MetadataContentApprovalStatusOptions.NoChange)
+                                                    && _mappingSettings.MetadataSettings.FileContentApprovalStatus == ContentApprovalStatusOptions.DoNotUpdate)
                                                     && ((_taskSettings.DocumentContentType == null || String.IsNullOrEmpty(_taskSettings.DocumentContentType.Source))
                                                     && (_taskSettings.FolderContentType == null || String.IsNullOrEmpty(_taskSettings.FolderContentType.Source))))
                                     {
@@ -315,7 +315,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                             // upload.
                                             if (_x64updater == null || !_x64updater.CanUpdateSystemMetadata)
                                             {
-                                                if (_mappingSettings != null && _mappingSettings.MetadataSettings.FileContentApprovalStatus != MetadataContentApprovalStatusOptions.NoChange && _list.IsVPListDespositionEnabled())
+                                                if (_mappingSettings != null && _mappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.DoNotUpdate && _list.IsVPListDespositionEnabled())
                                                 {
                                                     _curFile.SetMetaDataIgnore(MetadataSkipKeyword.doc_Approval_Status, _approvalStatus.ToString());
                                                     _curFile.SetMetaDataIgnore(MetadataSkipKeyword.doc_Approval_Comment, _createdBy);
@@ -473,7 +473,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     if (IsFileLocked(ioEx))
                     {
                         _result = true;
-                        IncrementFileImported(_curItem.Index, _list.Id, _curItem.SourceSize);
+                        IncrementFileImported(_curItem.Index, _list.ServerRelativeUrl, _curItem.SourceSize);
                         // Because the tracker is null, FileUpdateProcess cannot read
                         // _activityData.Remarks and its outer catch logs instead.
                         _activityData = null;
@@ -750,7 +750,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         // permissions were mapped, or for forced check-out on 2010.
                         if (_list.Ctx.ServerVersion.VersionFamily == SPVersionFamily.SharePoint2007
                             || (_x64updater != null && _x64updater.CanUpdateSystemMetadata
-                                && _mappingSettings != null && (_mappingSettings.MetadataSettings.ImportFileModifiedBy || _mappingSettings.MetadataSettings.FileContentApprovalStatus != MetadataContentApprovalStatusOptions.NoChange))
+                                && _mappingSettings != null && (_mappingSettings.MetadataSettings.ImportFileModifiedBy || _mappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.DoNotUpdate))
                             || (_ntfsMappingOption == NTFSMappingOptions.AssignFromMapping
                                 || (_list.IsForceCheckOutEnabled() && _list.Ctx.ServerVersion.VersionFamily == SPVersionFamily.SharePoint2010)))
                         {

@@ -24,7 +24,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// <param name="errorMessage">Error message.</param>
         /// <param name="value">NTFS User/Group Name.</param>
         /// <param name="columnName">Task column name.</param>
-        private string GetSystemUserIDFromMapping(Model.Remote.ListDetails list, out string errorMessage, string value, string columnName, ref string loginName)
+        private string GetSystemUserIDFromMapping(ListDetails list, out string errorMessage, string value, string columnName, ref string loginName)
         {
             string result = Resources.SystemNotFoundString;
             // Only the local copy is passed by ref to the resolver. Whatever login name it
@@ -341,11 +341,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         }
 
         //Content approval Service Check
-        private string CheckServiceStatusForContentApproval(bool isFileItem, Model.Remote.ListDetails listDetails)
+        private string CheckServiceStatusForContentApproval(bool isFileItem, ListDetails listDetails)
         {
             string errorMsg = string.Empty;
             bool isFileTask = false;
-            Model.Remote.ListDetails destinationListDetails = null;
+            ListDetails destinationListDetails = null;
 
             try
             {
@@ -355,7 +355,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 if (isFileTask)
                 {
                     //File Item
-                    if (_mappingSettings != null && _mappingSettings.MetadataSettings.FileContentApprovalStatus != MetadataContentApprovalStatusOptions.None)
+                    if (_mappingSettings != null && _mappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.None)
                     {
                         // An approval-enabled list still fails this check when the updater is
                         // missing or has no way to set system metadata.
@@ -391,7 +391,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 else
                 {
                     //Folder Item
-                    if (_mappingSettings != null && _mappingSettings.MetadataSettings.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.None)
+                    if (_mappingSettings != null && _mappingSettings.MetadataSettings.FolderContentApprovalStatus != ContentApprovalStatusOptions.None)
                     {
                         // Folders reuse the file message resources, so a folder warning reads the
                         // same as a file warning.

@@ -5,6 +5,7 @@
 // BUILD.md; only the separators that the code splits and filters by have their plain values).
 using System;
 using System.Collections.Generic;
+using System.Data;
 using System.IO;
 using System.Text;
 using System.Xml.Linq;
@@ -127,6 +128,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         private const string _txt_LessThan = "<";
         private const string _txt_GreaterThan = ">";
         private const string _txt_Percentage = "%";
+        /// <summary>The status of an entry whose rules are not satisfied (TaskRunner.13).</summary>
+        private const string NotSatisfied = nameof(NotSatisfied);
         #endregion
 
         #region Nested types (as in the migrator's runner of the same family, 018 TaskRunnerCore.62)
@@ -292,6 +295,222 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskRunner.SerializeTaskValidationActivity", ex.Message);
             }
+        }
+        #endregion
+
+        /// <summary>
+        /// A source path or URL with its percent-escapes decoded (as the list updater's runner of the same family does,
+        /// 023 TaskRunnerCore.7): Uri's decoding, else the web decoding; empty when neither can.
+        /// </summary>
+        private string UnescapeDataString(string url)
+        {
+            try
+            {
+                return Uri.UnescapeDataString(url);
+            }
+            catch (Exception e)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(_EventIdentifier, "UnescapeDataString", url, e.Message);
+            }
+            try
+            {
+                return System.Web.HttpUtility.UrlDecode(url);
+            }
+            catch (Exception)
+            {
+                return string.Empty;
+            }
+        }
+
+        /// <summary>The delimiter of the run's text logs and source lists: the product's text delimiter (Initialize).</summary>
+        private void InitializeProductDelimiter()
+        {
+            _textDelimiter = _productSettings.JetTextDelimiter;
+        }
+
+        /// <summary>The target library of the entry being imported (TaskRunner.15 opens it through the web of the entry's destination).</summary>
+        internal Pelvera.SharePoint.Lists.List _list;
+
+        #region Counters of the run and its imported items (each file and folder step ends in one of these)
+        // The counters feed the progress and the summary (TaskRunner.26, TaskRunner.20); the library statistics and
+        // the entry's remaining files, folders and bytes are kept in TaskStatus.xml and the task entries. A handled
+        // file or folder, whatever its result, is read off its entry's remaining count.
+        private void CountFile(int entryIndex, string libraryUrl, double size, string counter)
+        {
+            _runnerListStatistics?.AddResult(libraryUrl, counter, size);
+            _runnerEntries?.ModifyEntryDetails(entryIndex, "TotalFileRead", 1, true, size);
+        }
+
+        private void CountFolder(int entryIndex, string libraryUrl, string counter)
+        {
+            _runnerListStatistics?.AddResult(libraryUrl, counter, 0);
+            _runnerEntries?.ModifyEntryDetails(entryIndex, "TotalFolderRead", 1, false, 0);
+        }
+
+        internal void IncrementFileImported(int entryIndex, string libraryUrl, double size)
+        {
+            _totalFiles++;
+            _totalSize += size;
+            CountFile(entryIndex, libraryUrl, size, "FilesImported");
+        }
+
+        internal void IncrementFileError(int entryIndex, string libraryUrl, double size)
+        {
+            _fileImportErrors++;
+            _errorSize += size;
+            CountFile(entryIndex, libraryUrl, size, "FileErrors");
+        }
+
+        internal void IncrementFileIgnored(int entryIndex, string libraryUrl, double size)
+        {
+            _filesIgnored++;
+            CountFile(entryIndex, libraryUrl, size, "FilesIgnored");
+        }
+
+        /// <summary>A folder imported; one that the run itself created for the path (isNewFolder) is not counted.</summary>
+        internal void IncrementFolderImported(int entryIndex, string libraryUrl, bool isNewFolder)
+        {
+            if (isNewFolder)
+                return;
+            _totalFolders++;
+            CountFolder(entryIndex, libraryUrl, "FoldersImported");
+        }
+
+        internal void IncrementFolderError(int entryIndex, string libraryUrl, string sourcePath, string folderUrl, string remarks)
+        {
+            _folderImportErrors++;
+            CountFolder(entryIndex, libraryUrl, "FolderErrors");
+        }
+
+        internal void IncrementFolderIgnored(int entryIndex, string libraryUrl, string sourcePath, string folderUrl, string remarks)
+        {
+            _foldersIgnored++;
+            CountFolder(entryIndex, libraryUrl, "FoldersIgnored");
+        }
+
+        /// <summary>An entry whose destination can't be reached: none of it is imported.</summary>
+        internal void IncrementError(int entryIndex, string sourcePath, string destinationPath, string message)
+        {
+            _inputErrors++;
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(_EventIdentifier, sourcePath, destinationPath, message);
+        }
+
+        /// <summary>The items this task imported (ImportedItems.xml in the task's audit folder), one row a destination and source.</summary>
+        private void CreateImportedItemsTable()
+        {
+            _tableImportedItems = new DataTable("ImportedItem");
+            DataColumn destination = _tableImportedItems.Columns.Add("DestinationPath", typeof(string));
+            DataColumn source = _tableImportedItems.Columns.Add("SourcePath", typeof(string));
+            _tableImportedItems.Columns.Add("ImportedDate", typeof(DateTime));
+            _tableImportedItems.Columns.Add("TaskHistoryPath", typeof(string));
+            _tableImportedItems.PrimaryKey = new[] { destination, source };
+        }
+
+        private void LoadImportedItemsIntoDatatable(string importedItemsFilePath)
+        {
+            _tableImportedItems.ReadXml(importedItemsFilePath);
+        }
+
+        private void WriteImportedItems(string importedItemsFolderPath, string importedItemsFilePath)
+        {
+            if (!Directory.Exists(importedItemsFolderPath))
+                Directory.CreateDirectory(importedItemsFolderPath);
+            _tableImportedItems.WriteXml(importedItemsFilePath, XmlWriteMode.WriteSchema);
+        }
+
+        /// <summary>Records an imported item; one imported again keeps its row with the new date and history.</summary>
+        internal void AddImportedItems(string destinationPath, string sourcePath, DateTime importDate, string taskHistoryPath)
+        {
+            if (_tableImportedItems == null)
+                return;
+            DataRow row = _tableImportedItems.Rows.Find(new object[] { destinationPath, sourcePath });
+            if (row == null)
+            {
+                row = _tableImportedItems.NewRow();
+                row["DestinationPath"] = destinationPath;
+                row["SourcePath"] = sourcePath;
+                _tableImportedItems.Rows.Add(row);
+            }
+            row["ImportedDate"] = importDate;
+            row["TaskHistoryPath"] = taskHistoryPath;
+        }
+        #endregion
+
+        #region Document properties of the file being imported (DSOFile)
+        // The run opens the properties of each source file once (CreateInstanceForFilePropertyContainers, TaskRunner.17)
+        // and reads the mapped ones by name until it clears them; as the engine's other copy reads them
+        // (DocumentImporter.12 ReadCustomProperty / ReadDocumentProperties): a custom property of that name, else the
+        // summary property of that name.
+        private readonly Dictionary<string, DSOFile.OleDocumentProperties> _filePropertyContainers =
+            new Dictionary<string, DSOFile.OleDocumentProperties>(StringComparer.InvariantCultureIgnoreCase);
+
+        private void CreateInstanceForFilePropertyContainers(string sourcePath)
+        {
+            ClearFilePropertyContainers();
+            if (System.IO.File.Exists(sourcePath))
+                FilePropertyContainer(sourcePath);
+        }
+
+        private DSOFile.OleDocumentProperties FilePropertyContainer(string filePath)
+        {
+            DSOFile.OleDocumentProperties properties;
+            if (!_filePropertyContainers.TryGetValue(filePath, out properties))
+            {
+                properties = new DSOFile.OleDocumentProperties();
+                properties.Open(filePath, true, DSOFile.dsoFileOpenOptions.dsoOptionOpenReadOnlyIfNoWriteAccess);
+                _filePropertyContainers.Add(filePath, properties);
+            }
+            return properties;
+        }
+
+        private void ClearFilePropertyContainers()
+        {
+            foreach (DSOFile.OleDocumentProperties properties in _filePropertyContainers.Values)
+                properties.Close(false);
+            _filePropertyContainers.Clear();
+        }
+
+        /// <summary>The value of the file's document property propertyName; errorMessage says why there is none.</summary>
+        private string FetchFileProperties(string propertyName, string filePath, out string errorMessage)
+        {
+            errorMessage = string.Empty;
+            try
+            {
+                DSOFile.OleDocumentProperties properties = FilePropertyContainer(filePath);
+                foreach (DSOFile.CustomProperty custom in properties.CustomProperties)
+                {
+                    if (string.Equals(custom.Name, propertyName, StringComparison.InvariantCultureIgnoreCase))
+                        return Convert.ToString(custom.get_Value());
+                }
+                System.Reflection.PropertyInfo summary = typeof(DSOFile.SummaryProperties).GetProperty(propertyName.Trim(),
+                    System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.IgnoreCase);
+                if (summary != null)
+                    return Convert.ToString(summary.GetValue(properties.SummaryProperties));
+                errorMessage = "No document property " + propertyName;
+            }
+            catch (Exception ex)
+            {
+                errorMessage = ex.Message;
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(_EventIdentifier, "FetchFileProperties", filePath, ex.Message);
+            }
+            return string.Empty;
+        }
+
+        /// <summary>
+        /// The value a formula names (TaskRunner.25): a metadata column of the item's row for the metadata source, else
+        /// a document property of the file (as the list updater's runner of the same family does for its row,
+        /// 023 TaskRunnerCore.7 ValueFromSource). A name the row does not hold gives an empty value and a log entry.
+        /// </summary>
+        private string ValueFromSource(string fieldName, string sourceType, Dictionary<string, object> metadata, string filePath)
+        {
+            string errorMessage;
+            if (!string.Equals(sourceType, Compat.EvaluateFormula_SourceType_MetaData(), StringComparison.InvariantCultureIgnoreCase))
+                return FetchFileProperties(fieldName.Trim(), filePath, out errorMessage);
+            object value;
+            if (metadata != null && metadata.TryGetValue(fieldName.Trim(), out value))
+                return Convert.ToString(value);
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(_EventIdentifier, "ValueFromSource", fieldName, filePath);
+            return string.Empty;
         }
         #endregion
     }

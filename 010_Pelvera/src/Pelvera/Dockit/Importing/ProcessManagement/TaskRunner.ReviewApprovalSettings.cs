@@ -235,7 +235,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 {
                     // Approver comments are only evaluated when the status is not fixed to
                     // Approved; otherwise an empty comment is returned.
-                    if (_mappingSettings.MetadataSettings.FileContentApprovalStatus != MetadataContentApprovalStatusOptions.Approved)
+                    if (_mappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.Approved)
                     {
                         #region approver comments evaluation
                         // There is no default case, so an unlisted option returns an empty comment

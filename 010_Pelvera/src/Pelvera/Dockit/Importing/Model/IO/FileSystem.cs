@@ -40,6 +40,36 @@ namespace Pelvera.Dockit.Importing.Model.IO
         {
             return new FileInfo(path).Length;
         }
+
+        // The runner's (TaskRunner) file helpers. The longPath forms list a folder whose path is past the platform's
+        // path limit; System.IO lists such paths itself here, so both forms read the folder the same way.
+        public static List<string> GetFiles(string path, SearchOption searchOption, bool longPath, out long contentSize)
+        {
+            return GetFiles(path, searchOption, out contentSize);
+        }
+
+        public static bool Exists(string path)
+        {
+            return System.IO.File.Exists(path);
+        }
+
+        /// <summary>A file that the system marks as its own (skipped by the import).</summary>
+        public static bool IsSystemFile(string path)
+        {
+            return (System.IO.File.GetAttributes(path) & FileAttributes.System) == FileAttributes.System;
+        }
+
+        /// <summary>The file's name, with or without its extension.</summary>
+        public static string Name(string path, bool withExtension)
+        {
+            return withExtension ? System.IO.Path.GetFileName(path) : System.IO.Path.GetFileNameWithoutExtension(path);
+        }
+
+        /// <summary>The folder that holds the file.</summary>
+        public static string GetDirectoryName(string path)
+        {
+            return System.IO.Path.GetDirectoryName(path);
+        }
     }
 
     /// <summary>
@@ -51,5 +81,57 @@ namespace Pelvera.Dockit.Importing.Model.IO
         {
             return System.IO.Directory.GetDirectories(path, "*", searchOption).ToList();
         }
+
+        // The runner's (TaskRunner) folder helpers; the longPath form as File.GetFiles'.
+        public static List<string> GetFolders(string path, SearchOption searchOption, bool longPath)
+        {
+            return GetFolders(path, searchOption);
+        }
+
+        public static bool Exists(string path)
+        {
+            return System.IO.Directory.Exists(path);
+        }
+
+        public static void CreateDirectory(string path)
+        {
+            System.IO.Directory.CreateDirectory(path);
+        }
+
+        public static void Delete(string path)
+        {
+            System.IO.Directory.Delete(path);
+        }
+
+        /// <summary>The folder's own name (its last segment): the name it gets at the destination.</summary>
+        public static string GetDirectoryName(string path)
+        {
+            return System.IO.Path.GetFileName(path);
+        }
+
+        /// <summary>A folder that the system marks as its own (skipped by the import).</summary>
+        public static bool IsSystemDirectory(string path)
+        {
+            return (new DirectoryInfo(path).Attributes & FileAttributes.System) == FileAttributes.System;
+        }
+
+        /// <summary>Whether the path is past the longest path that the Windows file functions take (MAX_PATH).</summary>
+        public static bool IsExitsPathMaxLimit(string path)
+        {
+            return path.Length >= MaxPath;
+        }
+
+        private const int MaxPath = 260;
+
+        public static bool IsDirectoryContentsEmpty(string path)
+        {
+            return !System.IO.Directory.EnumerateFileSystemEntries(path).Any();
+        }
+    }
+
+    /// <summary>Path parts of the runner (TaskRunner): the separator of the destination's URLs.</summary>
+    public static class Path
+    {
+        public const string Separator2 = "/";
     }
 }

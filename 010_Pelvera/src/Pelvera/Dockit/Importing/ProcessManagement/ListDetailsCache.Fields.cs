@@ -1,0 +1,28 @@
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.Data;
+using Pelvera.SharePoint.Lists;
+using Pelvera.DMS.Controls;
+
+namespace Pelvera.Dockit.Importing.ProcessManagement
+{
+    // The fields of ListDetailsCache that its constructor fills and its properties hand out (the half of the class that
+    // the first commit does not hold), typed from those uses.
+    public partial class ListDetailsCache
+    {
+        List _list;
+        Dictionary<DataColumn, ListField> _validExternalColumns;
+        Dictionary<MappingColumns, ListField> _validSpecificColumns;
+        Dictionary<MappingColumns, ListField> _validMetadataColumns;
+        Dictionary<MappingColumns, ListField> _validFunctionlColumns;
+        Dictionary<MappingColumns, ListField> _validFilePropertyColumns;
+        List<ListField> _validColumns;
+        Dictionary<ListField, StringCollection> _choiceFields;
+        List<ListField> _skippedFields;
+        Dictionary<ListField, ListField> _localCachingFields;
+        List<ListField> _unMappedRequiredFields;
+        ListField _contentTypeField;
+        ListField _contentTypeIDField;
+        ListField _managedKeywordsField;
+    }
+}
