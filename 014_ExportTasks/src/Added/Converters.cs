@@ -6,6 +6,60 @@ namespace Converters
     {
         /// <summary>A CSV cell: the same quoting as the action logs (FormatHelper.StringMatcher).</summary>
         internal static string __nfeb47176d90926c05dadeb5c(string value) => FormatHelper.StringMatcher.Escape(value);
+
+        /// <summary>A column value without the lists web service's "id;#" tag (ValueConverter.Normalize).</summary>
+        internal static string __n980cb59d964d9ae4a815a331(string value) => ValueConverter.Normalize(value);
+
+        internal static string KO83yZ(string url) => UrlHelper.BuildKey(url);
+
+        internal static string KO83yZ(System.Uri webUri, string url) => UrlHelper.BuildKey(webUri, url);
+
+        internal static string __n19ceaad96a94e71dafd50010(string text) => UrlHelper.Encode(text);
+    }
+
+    /// <summary>A yes/no column's value as the metadata file shows it.</summary>
+    internal static class __neb6fdc09494c331b65b0012f
+    {
+        internal static string __n1d9ef99b305da053e3201733(bool value) => value ? "Yes" : "No";
+    }
+
+    /// <summary>A date as the version columns are matched by it: to the whole second.</summary>
+    internal static class __nac7c2d90d8c24fd08414354e
+    {
+        internal static System.DateTime peVM4Z(System.DateTime value) => new System.DateTime(value.Year, value.Month, value.Day, value.Hour, value.Minute, value.Second, value.Kind);
+    }
+
+    /// <summary>
+    /// The addresses the task family keys its items by (the file tasks also call it UrlConverter, UrlExtensions and
+    /// UrlUtility):
+    /// an item's key is its server-relative address, its source address the absolute one.
+    /// </summary>
+    internal static class UrlHelper
+    {
+        /// <summary>The key of a server-relative address: the address without a closing slash.</summary>
+        internal static string BuildKey(string url) => (url ?? string.Empty).TrimEnd('/');
+
+        internal static string Normalize(string url) => BuildKey(url);
+
+        /// <summary>The absolute address of a server-relative one on the web's host.</summary>
+        internal static string BuildKey(System.Uri webUri, string url) => new System.Uri(webUri, url ?? string.Empty).AbsoluteUri;
+
+        internal static string Normalize(System.Uri webUri, string url) => BuildKey(webUri, url);
+
+        internal static string GetAbsoluteUrl(System.Uri webUri, string url) => BuildKey(webUri, url);
+
+        internal static string Combine(System.Uri webUri, string url) => BuildKey(webUri, url);
+
+        /// <summary>Text for a quoted literal of the export database's queries: quotes doubled.</summary>
+        internal static string Encode(string text) => (text ?? string.Empty).Replace("'", "''");
+
+        internal static string EscapeQueryText(string text) => Encode(text);
+
+        internal static string EscapeQueryValue(string text) => Encode(text);
+
+        internal static string CombineUrl(System.Uri webUri, string url) => BuildKey(webUri, url);
+
+        internal static string ToAbsoluteUrl(System.Uri webUri, string url) => BuildKey(webUri, url);
     }
 
     /// <summary>Values of the lists web service's rows as the list exporter reads them.</summary>

@@ -8,7 +8,6 @@
 //   csa/csb/csc/csd/shqTH/cse    -> the metadata data set and its list, column, flag, view and extra tables
 //   csf/slvhnZ/PMp4rZ            -> the result data set and its summary and list tables
 //   unHF7Z                       -> the activity folder; csg -> CanContinue; crq -> the run's account
-// This file joins the build together with the engine group (see the csproj).
 using System;
 using System.Collections.Concurrent;
 using System.Data;
@@ -90,6 +89,12 @@ namespace ExportTasks
         internal ConcurrentDictionary<int, ResolutionCaches> t9ouSZ => pageCaches;
 
         internal ExtendedActionLogWriter a05Z4Z => extendedLog;
+
+        /// <summary>The program's runner interface (App.Core.ITaskRunner): runs the task to its end.</summary>
+        public Pelvera.SPListX.RunTaskResult RunTask(string taskName, ref bool isScheduleRun)
+        {
+            return RunTaskAsync(taskName, isScheduleRun).GetAwaiter().GetResult();
+        }
     }
 
     public abstract partial class ServerConnectionBase

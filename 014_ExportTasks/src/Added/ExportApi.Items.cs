@@ -40,7 +40,7 @@ namespace ExportApi
     }
 
     /// <summary>A folder of a list.</summary>
-    public class ExportItem : ModelHandle<SPFolderCache>
+    public partial class ExportItem : ModelHandle<SPFolderCache>
     {
         internal ExportItem(SPFolderCache folder) : base(folder)
         {
@@ -69,7 +69,7 @@ namespace ExportApi
     }
 
     /// <summary>A list item or file being exported (the item exporters also name it ListItemInfo).</summary>
-    public class ExportFile : ModelHandle<SPItemCache>
+    public partial class ExportFile : ModelHandle<SPItemCache>, IExportItem
     {
         internal ExportFile(SPItemCache item) : base(item)
         {
@@ -96,6 +96,33 @@ namespace ExportApi
         public string GetVersionLabel() => Target.UIVersionString;
 
         public string GetVersionId() => Target.UIVersion;
+
+        public string GetModifiedDate() => Target.Modified;
+
+        public string GetTitle() => Target.Title;
+
+        /// <summary>The file's name: the last part of its address.</summary>
+        public string GetName() => System.IO.Path.GetFileName((Target.ItemUrl ?? string.Empty).TrimEnd('/'));
+
+        /// <summary>The item's unique id.</summary>
+        public Task<Guid> GetTaskIdAsync() => Target.UniqueId;
+
+        public async Task<Dictionary<ExportContext2, FieldCellValue>> GetFieldValuesAsync()
+        {
+            return (await Target.ItemProperties).ToDictionary(p => new ExportContext2(p.Key) { OwnerList = GetList() }, p => new FieldCellValue(p.Value));
+        }
+
+        /// <summary>The file's versions, read.</summary>
+        public async Task<IList<ExportVersion>> GetVersionsAsync()
+        {
+            return (await Target.Versions).Select(v => new ExportVersion(v)).ToList();
+        }
+
+        /// <summary>The item's attachments, read.</summary>
+        public async Task<IList<ExportAttachment>> GetAttachmentsAsync()
+        {
+            return (await Target.Attachments).Select(a => new ExportAttachment(a)).ToList();
+        }
 
         /// <summary>A version label as a version id: major * 512 + minor ("1.2" gives 514).</summary>
         public static double ParseVersion(string label) => SPItemCache.GetUIVersion(label);

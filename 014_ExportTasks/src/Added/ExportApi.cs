@@ -229,12 +229,12 @@ namespace ExportApi
         public Task<string> GetRootFolderUrlAsync() => Task.FromResult(new Uri(new Uri(List.ParentWeb.Url), List.ServerRelativeUrl).AbsoluteUri);
 
         /// <summary>The list's columns as read when the list was mounted.</summary>
-        public IList<ExportContext2> GetFields() => List.CachedFields.Select(f => new ExportContext2(f)).ToList();
+        public IList<ExportContext2> GetFields() => List.CachedFields.Select(f => new ExportContext2(f) { OwnerList = this }).ToList();
 
         public Task<IList<ExportContext2>> GetFieldsAsync() => Task.FromResult(GetFields());
     }
 
-    public class ExportContext2 : ModelHandle<SPFieldCache>
+    public partial class ExportContext2 : ModelHandle<SPFieldCache>
     {
         internal ExportContext2(SPFieldCache field) : base(field)
         {

@@ -5,5 +5,8 @@ namespace ExportTasks
     internal partial class MetadataRuleExporter2
     {
         private readonly ExportApi.ExportOptions exportOptions;
+
+        /// <summary>The item rules, as the file tasks read them.</summary>
+        internal string KlmznZ => ItemRules;
     }
 }

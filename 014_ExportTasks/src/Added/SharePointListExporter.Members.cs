@@ -27,7 +27,8 @@ namespace ExportTasks
         {
             ErrorOccurred = 0,
             Satisfied,
-            NotSatisfied
+            NotSatisfied,
+            Not_Satisfied = NotSatisfied
         }
 
         internal enum DateRangeEnum
@@ -40,6 +41,29 @@ namespace ExportTasks
             ChangedOnYesterday,
             LastOneWeek,
             LastTwoWeek
+        }
+
+        /// <summary>How a bound of a range counts (RangeExtensions.IsInRange).</summary>
+        internal enum Range
+        {
+            Open,
+            Closed,
+            OpenClosed,
+            ClosedOpen
+        }
+
+        /// <summary>
+        /// Whether a file is exported with its versions: the file exporters set it from the file's version count
+        /// (under their own names for the two values), and ExportTaskBase walks the versions for AllVersions.
+        /// </summary>
+        internal enum FileType
+        {
+            LatestVersion = 0,
+            AllVersions = 1,
+            Single = LatestVersion,
+            MajorMinor = AllVersions,
+            Ascii = LatestVersion,
+            Binary = AllVersions
         }
 
         /// <summary>The outcome of a run, as ExportContext2.ExportResult records it per list.</summary>

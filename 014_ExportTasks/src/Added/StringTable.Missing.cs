@@ -94,6 +94,11 @@ namespace App.Resources
         internal static string LoadTermErrorText() => nameof(LoadTermErrorText);
         internal static string LoadUsersError() => nameof(LoadUsersError);
         internal static string LogSource() => nameof(LogSource);
+        internal static string Љ() => nameof(Љ);
+        internal static string ReadFieldTypeText1() => nameof(ReadFieldTypeText1);
+        internal static string ReadFieldTypeText2() => nameof(ReadFieldTypeText2);
+        internal static string ReadFieldTypeText3() => nameof(ReadFieldTypeText3);
+        internal static string ReadRenamedFieldTitle() => nameof(ReadRenamedFieldTitle);
         internal static string LogTableName() => nameof(LogTableName);
         internal static string LoginNamePath() => nameof(LoginNamePath);
         internal static string LoginNameXPath() => nameof(LoginNameXPath);

@@ -53,7 +53,7 @@ namespace ExportTasks
         /// <param name="libraryItem">The library item.</param>
         /// <param name="subTask">The sub task.</param>
         /// <param name="localLibraryPath">The local destination folder.</param>
-        internal AttachmentDownloader(ExportApi.__n83302287f30a7d48302e88c3 file, ExportApi.__nfeee63a2e7f39829b266b790 libraryItem, ExportTaskBase subTask, string localLibraryPath)
+        internal AttachmentDownloader(ExportApi.ExportAttachment file, ExportApi.ExportFile libraryItem, ExportTaskBase subTask, string localLibraryPath)
         {
             qx = file;
             qy = libraryItem;
@@ -90,8 +90,8 @@ namespace ExportTasks
                 _TotalFileSize = _HyperActionRow.ByteCount;
                 // The size reported by the server is added to the shared totals before any
                 // download, so several downloaders running at once update them atomically.
-                Interlocked.Add(ref _SubTask.Session.HvrGvZ.SYKVk, _TotalFileSize);
-                Interlocked.Add(ref _SubTask.ExportSettings.OF86hZ.SYKVk, _TotalFileSize);
+                Interlocked.Add(ref _SubTask.Session.HvrGvZ.TotalByteCount, _TotalFileSize);
+                Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _TotalFileSize);
 
                 bool fileExists = false;
 
@@ -317,16 +317,16 @@ namespace ExportTasks
                     // Attempt counters rise once per opened stream, whether or not the download
                     // then succeeds.
                     Interlocked.Increment(ref _SubTask.Session.crz.AttemptTally);
-                    Interlocked.Increment(ref _SubTask.ExportSettings.OF86hZ.xt);
+                    Interlocked.Increment(ref _SubTask.ExportSettings.ItemDataRecord.RowCount);
                     Interlocked.Add(ref _SubTask.Session.crz.TotalByteCount, _FileSize);
-                    Interlocked.Add(ref _SubTask.ExportSettings.OF86hZ.xp, _TotalFileSize);
+                    Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.ExportedSize, _TotalFileSize);
 
                     try
                     {
                         // The routes are tried in order: the file's own stream copy when
                         // supported, the legacy route when preferred or when the path matches an
                         // excluded suffix, otherwise HTTP GET streamed from the headers.
-                        if (qx.JITfJ(default(ExportApi.__n83302287f30a7d48302e88c3.FeatureSupported)))
+                        if (qx.JITfJ(default(ExportApi.ExportAttachment.FeatureSupported)))
                         {
                             if (!await qx.Ro0rW(fileStream))
                             {
@@ -378,9 +378,9 @@ namespace ExportTasks
                 // or lower.
                 if ((int)qz.__nb51a80b70327edd44be69cbd() <= 2)
                 {
-                    Interlocked.Add(ref _SubTask.Session.HvrGvZ.SYKVk, _FileSize);
-                    Interlocked.Add(ref _SubTask.ExportSettings.OF86hZ.SYKVk, _FileSize);
-                    Interlocked.Add(ref _SubTask.ExportSettings.OF86hZ.xp, _FileSize);
+                    Interlocked.Add(ref _SubTask.Session.HvrGvZ.TotalByteCount, _FileSize);
+                    Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.TotalSize, _FileSize);
+                    Interlocked.Add(ref _SubTask.ExportSettings.ItemDataRecord.ExportedSize, _FileSize);
                     Interlocked.Add(ref _SubTask.Session.crz.TotalByteCount, _FileSize);
                 }
 
@@ -395,9 +395,9 @@ namespace ExportTasks
                 }
 
                 Metrics.EvalLimitGuard.U8RgD(_FileSize);
-                Metrics.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-                Metrics.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(_SubTask.Session.SiteUrl, _SubTask.Session.ListName, _FileSize, 1d, ((Pelvera.SPListX.TaskBase)SharePointListExporter.TaskSettings).__n48427b9fcbd9ec5c6fe2d22f());
-                Metrics.__ne6f69c6e598b9249d3fb4eca.__nae8954d00b42c4f72eb3491d();
+                Metrics.UsageCounter.Begin();
+                Metrics.UsageCounter.Record(_SubTask.Session.SiteUrl, _SubTask.Session.ListName, _FileSize, 1d, ((Pelvera.SPListX.TaskBase)SharePointListExporter.TaskSettings).GetTaskName());
+                Metrics.UsageCounter.End();
             }
             catch (UnauthorizedAccessException ex)
             {

@@ -7,7 +7,7 @@ namespace ExportTasks
 	/// Holds the state of one list. It keeps its table rows so that repeated Execute calls update
 	/// those rows instead of adding new ones.
 	/// </summary>
-	internal class ExportContext2
+	internal partial class ExportContext2
 	{
 		internal enum ExportResult
 		{

@@ -82,7 +82,7 @@ namespace ExportTasks
 			{
 				return new ItemExporter5(item, session, sourceKey, settings, options);
 			}
-			else if (item.GetList().GetBaseType() == Pelvera.SharePoint.Core.SPBaseType.File)
+			else if (item.GetList().GetBaseType() == Pelvera.SharePoint.Core.SPBaseType.DocumentLibrary)
 			{
 				return new ItemExporter3(item, session, sourceKey, settings, options);
 			}
@@ -163,7 +163,7 @@ namespace ExportTasks
 			{
 				var versionfiles = await ExportItem.GetVersionsAsync();
 
-				Interlocked.Add(ref ExportSession.Progress.TotalVersionCount, versionfiles.Count);
+				Interlocked.Add(ref ExportSession.Progress.QueuedTally, versionfiles.Count);
 
 				foreach (var version in versionfiles)
 				{
@@ -251,7 +251,7 @@ namespace ExportTasks
 				{
 					if (ResultInfo.Revision < 0)
 					{
-						this.Session.ErrorLog.Add(actionLogSettings);
+						this.Session.ErrorLog.WriteAction(actionLogSettings);
 						this.Session.IncrementErrorCount();
 					}
 				}
@@ -273,7 +273,7 @@ namespace ExportTasks
 				this.ExportItem.GetVersionLabel();
 				var exportedOn = DateTime.UtcNow;
 				var query = string.Format(StringTable.ReadText247() + this.ExportItem.GetId() + StringTable.ReadText248(), UrlExtensions.EscapeQueryText(StringTable.ReadText249() + sourceAddress + StringTable.ReadText249()));
-				count = await this.ExportSession.Database.QueryAsync<ItemVersionRecord>(new SQLiteCommand(query), c => count++);
+				count = await this.ExportSession.Database.ReadEntities<ItemVersionRecord>(new SQLiteCommand(query), c => count++);
 
 				if (count == 0)
 				{
@@ -293,8 +293,8 @@ namespace ExportTasks
 				command.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
 				command.Parameters.AddWithValue(StringTable.ReadText254(), this.Author);
 
-				await this.ExportSession.Database.PrepareCommandAsync(command);
-				await this.ExportSession.Database.ExecuteNonQueryAsync(command);
+				await this.ExportSession.Database.SubmitCommandAsync(command);
+				await this.ExportSession.Database.EnqueueWriteAsync(command);
 			}
 			catch (Exception ex)
 			{
@@ -433,7 +433,7 @@ namespace ExportTasks
 		{
 			try
 			{
-				this.ExportSession.ResolutionCacheMap.TryGetValue(this.Settings.CurrentItem.ListId, out this.VersionCache);
+				this.ExportSession.ResolutionCachesByIndex.TryGetValue(this.Settings.CurrentItem.ListId, out this.VersionCache);
 				if (this.VersionCache == null)
 				{
 					this.VersionCache = new ResolutionCaches( );
@@ -500,7 +500,7 @@ namespace ExportTasks
 					this.RecordData.ExportedBytes = this.ResultInfo.ByteCount;
 				}
 
-				this.ExportSession.StatisticsCollector.Add(this.RecordData);
+				this.ExportSession.StatisticsWriter.Write(this.RecordData);
 			}
 			catch (Exception ex)
 			{

@@ -34,7 +34,7 @@ namespace ExportTasks
         /// The item supplied here is the only source of version data. The related object read from
         /// it supplies the list, the paths and the transport.
         /// </summary>
-        internal ExportWorker(__n789f1b275dc53330be0a46bc item, ExportTaskBase exportTask)
+        internal ExportWorker(ExportVersion item, ExportTaskBase exportTask)
         {
             zp = item;
             task = exportTask;
@@ -52,9 +52,9 @@ namespace ExportTasks
                     // every version looked at, including ones skipped later. Interlocked is used
                     // because these counters live on shared task and session objects.
                     fileStatistics.ByteCount = zp.__naca6d4e37debfe7d592652fd();
-                    Interlocked.Add(ref task.ExportSettings.OF86hZ.SYKVk, fileStatistics.ByteCount);
-                    Interlocked.Increment(ref task.ExportSettings.OF86hZ.xu);
-                    Interlocked.Add(ref task.Session.HvrGvZ.SYKVk, fileStatistics.ByteCount);
+                    Interlocked.Add(ref task.ExportSettings.ItemDataRecord.TotalSize, fileStatistics.ByteCount);
+                    Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.ItemTotal);
+                    Interlocked.Add(ref task.Session.HvrGvZ.TotalByteCount, fileStatistics.ByteCount);
                     sourceUrl = zp.x4GjlZ();
                     string webUrl = zo.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863();
                     string itemPath = await zo.__n3a21fcf66279c01ec0056d00();
@@ -96,7 +96,7 @@ namespace ExportTasks
                             {
                                 // When physical files are not exported, library versions still
                                 // count toward the session tally even though nothing is written.
-                                Interlocked.Increment(ref task.Session.crz.rp);
+                                Interlocked.Increment(ref task.Session.crz.AttemptTally);
                             }
                             fileStatistics.Tag = StringTable.ReadText279();
                             task.HasVersions = true;
@@ -160,9 +160,9 @@ namespace ExportTasks
                     if (!string.IsNullOrEmpty(SharePointListExporter.TaskSettings.FileOptions.VersionStartRange.Trim()) && !string.IsNullOrEmpty(SharePointListExporter.TaskSettings.FileOptions.VersionEndRange.Trim()))
                     {
 
-                        startValue = __nfeee63a2e7f39829b266b790.__nefbfe295abb4f21f3c1d6fc4(SharePointListExporter.TaskSettings.FileOptions.VersionStartRange.Trim());
+                        startValue = ExportFile.ParseVersion(SharePointListExporter.TaskSettings.FileOptions.VersionStartRange.Trim());
 
-                        endValue = __nfeee63a2e7f39829b266b790.__nefbfe295abb4f21f3c1d6fc4(SharePointListExporter.TaskSettings.FileOptions.VersionEndRange.Trim());
+                        endValue = ExportFile.ParseVersion(SharePointListExporter.TaskSettings.FileOptions.VersionEndRange.Trim());
                     }
 
                     // The range is closed, so both ends count. With 1..3, both 1.0 and 3.0 are
@@ -393,10 +393,10 @@ namespace ExportTasks
                     {
                         try
                         {
-                            Interlocked.Increment(ref task.Session.crz.rp);
-                            Interlocked.Increment(ref task.ExportSettings.OF86hZ.NNjy9);
-                            Interlocked.Add(ref task.ExportSettings.OF86hZ.xp, zp.__naca6d4e37debfe7d592652fd());
-                            Interlocked.Add(ref task.Session.crz.SYKVk, zp.__naca6d4e37debfe7d592652fd());
+                            Interlocked.Increment(ref task.Session.crz.AttemptTally);
+                            Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.RowCount);
+                            Interlocked.Add(ref task.ExportSettings.ItemDataRecord.ExportedSize, zp.__naca6d4e37debfe7d592652fd());
+                            Interlocked.Add(ref task.Session.crz.TotalByteCount, zp.__naca6d4e37debfe7d592652fd());
                             fileStatistics.Author = targetPath;
                             task.HasVersions = true;
                             if (!task.Session.csg)
@@ -406,7 +406,7 @@ namespace ExportTasks
                             // When the item supports the direct copy, that is tried first. The RPC
                             // write through WriteContentAsync is the fallback when it returns
                             // false.
-                            if (zp.JITfJ(__n789f1b275dc53330be0a46bc.FeatureSupported.Set))
+                            if (zp.JITfJ(ExportVersion.FeatureSupported.Set))
                             {
                                 if (!await zp.Ro0rW(stream))
                                 {
@@ -493,9 +493,9 @@ namespace ExportTasks
                     {
                         long fileSize = LongPathFile.GetFileSize(targetPath);
                         Metrics.EvalLimitGuard.U8RgD((double)fileSize);
-                        Metrics.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
-                        Metrics.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(task.Session.SiteUrl, task.Session.ListName, (double)fileSize, 1.0, SharePointListExporter.TaskSettings.__n48427b9fcbd9ec5c6fe2d22f());
-                        Metrics.__ne6f69c6e598b9249d3fb4eca.__nae8954d00b42c4f72eb3491d();
+                        Metrics.UsageCounter.Begin();
+                        Metrics.UsageCounter.Record(task.Session.SiteUrl, task.Session.ListName, (double)fileSize, 1.0, SharePointListExporter.TaskSettings.GetTaskName());
+                        Metrics.UsageCounter.End();
                         if (SharePointListExporter.TaskSettings.CompressionSettings.EnablePackaging && SharePointListExporter.TaskSettings.CompressionSettings.EnableFileVersionPackaging)
                         {
                             // From here on, targetPath points at the zip, so the SQLite row and
@@ -605,8 +605,8 @@ namespace ExportTasks
                         fileStatistics.Tag = StringTable.ReadText259();
                         fileStatistics.Revision = 0;
                         exportStatistics.ListDescription = StringTable.ReadText259();
-                        Interlocked.Increment(ref task.ExportSettings.OF86hZ.xz);
-                        Interlocked.Increment(ref task.Session.crz.rs);
+                        Interlocked.Increment(ref task.ExportSettings.ItemDataRecord.SkippedCount);
+                        Interlocked.Increment(ref task.Session.crz.SkippedTally);
                     }
                 }
                 else if (SharePointListExporter.TaskSettings.FileOptions.FileOverWriteOption)
@@ -677,7 +677,7 @@ namespace ExportTasks
                 // parameters.
                 string query = string.Format(StringTable.ReadText247() + zo.__n75d6f53eed260574c386292f() + StringTable.ReadText248(), Converters.__n80dd726806ceb6238feabd1c.__n19ceaad96a94e71dafd50010(StringTable.ReadText249() + zp.x4GjlZ() + StringTable.ReadText249()));
                 int count = 0;
-                int matches = await task.Session.Vtkbj.TEvml<ItemVersionRecord>(new SQLiteCommand(query), delegate
+                int matches = await task.Session.Database.ReadEntities<ItemVersionRecord>(new SQLiteCommand(query), delegate
                 {
                     count++;
                 });
@@ -688,13 +688,13 @@ namespace ExportTasks
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.x4GjlZ());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.aOcIAZ));
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
                     // The version is stored as its ToString form. IsVersionSelected parses it back
                     // with double.TryParse.
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), zp.__n75d6f53eed260574c386292f().ToString());
-                    await task.Session.Vtkbj.pQOXK(sQLiteCommand);
-                    await task.Session.Vtkbj.aas(sQLiteCommand);
+                    await task.Session.Database.SubmitCommandAsync(sQLiteCommand);
+                    await task.Session.Database.EnqueueWriteAsync(sQLiteCommand);
                 }
                 else
                 {
@@ -703,11 +703,11 @@ namespace ExportTasks
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Щ(), zo.__n75d6f53eed260574c386292f());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.Ъ(), zp.x4GjlZ());
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText251(), targetPath);
-                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.aOcIAZ));
+                    sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText252(), Path.GetDirectoryName(SharePointListExporter.DatabasePath));
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText253(), exportedOn);
                     sQLiteCommand.Parameters.AddWithValue(StringTable.ReadText254(), zp.__n75d6f53eed260574c386292f().ToString());
-                    await task.Session.Vtkbj.pQOXK(sQLiteCommand);
-                    await task.Session.Vtkbj.aas(sQLiteCommand);
+                    await task.Session.Database.SubmitCommandAsync(sQLiteCommand);
+                    await task.Session.Database.EnqueueWriteAsync(sQLiteCommand);
                 }
             }
             catch (Exception ex)

@@ -1,6 +1,6 @@
 namespace ExportTasks
 {
-    internal sealed class FileExporter : ExportTaskBase
+    internal sealed partial class FileExporter : ExportTaskBase
     {
         /// <summary>
         /// The local target folder, built in PrepareAsync and used by ExecuteAsync. It is empty
@@ -10,7 +10,7 @@ namespace ExportTasks
         
         internal FileExporter
         (
-            ExportApi.__nfeee63a2e7f39829b266b790 connection,
+            ExportApi.ExportFile connection,
             SharePointListExporter listExporter,
             string destinationPath, 
             ItemExporter6 itemExporter, 
@@ -61,15 +61,15 @@ namespace ExportTasks
                 {
                     this.ResultInfo.bWxRE = -1;
                     this.RecordData.bWxRE = -1;
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.HFGYp);
+                    System.Threading.Interlocked.Increment(ref this.ti.crz.ErrorCount);
                 }
                 
                 System.Uri siteUri = new System.Uri(this.tf.xmaZdZ().KsvQaZ().__n35486bd99d56c30be7b46863());
                 string folderUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
                 this.SourceAddress = Converters.__n80dd726806ceb6238feabd1c.KO83yZ(siteUri, folderUrl);
-                this.Author = ExportApi.__nfeee63a2e7f39829b266b790.__nefbfe295abb4f21f3c1d6fc4(this.tf.tiEAWZ()).ToString();
-                System.Threading.Interlocked.Increment(ref this.Settings.ActionRecordProperty.afo);
-                System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.VQ4KzZ);
+                this.Author = ExportApi.ExportFile.__nefbfe295abb4f21f3c1d6fc4(this.tf.tiEAWZ()).ToString();
+                System.Threading.Interlocked.Increment(ref this.Settings.ActionRecordProperty.ItemCount);
+                System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.ItemTotal);
             }
             catch(System.Exception exception)
             {
@@ -106,8 +106,8 @@ namespace ExportTasks
                 {
                     this.ResultInfo.bWxRE = 0;
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.rs);
-                    System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.xz);
+                    System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                    System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                     return false;
                 }
                 else if(this.Settings.CurrentItem.agr.ImportTopLevelOnly)
@@ -129,10 +129,10 @@ namespace ExportTasks
                         {
                             this.ResultInfo.bWxRE = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                            System.Threading.Interlocked.Increment(ref this.ti.crz.rs);
+                            System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
                             
                             // Unlike the other skip branches, this one does not increment
-                            // ItemDataRecord.xz.
+                            // ItemDataRecord.SkippedCount.
                             return false;
                         }
                     }
@@ -142,8 +142,8 @@ namespace ExportTasks
                         {
                             this.ResultInfo.bWxRE = 0;
                             this.ResultInfo.ahe = App.Resources.StringTable.ReadText329();
-                            System.Threading.Interlocked.Increment(ref this.ti.crz.rs);
-                            System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.xz);
+                            System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                            System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                             return false;
                         }
                     }
@@ -184,8 +184,8 @@ namespace ExportTasks
                         this.ResultInfo.ahe = App.Resources.StringTable.ReadText330();
                         this.RecordData.bWxRE = 0;
                         
-                        System.Threading.Interlocked.Increment(ref this.ti.crz.rs);
-                        System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.xz);
+                        System.Threading.Interlocked.Increment(ref this.ti.crz.SkippedTally);
+                        System.Threading.Interlocked.Increment(ref this.ExportSettings.ItemDataRecord.SkippedCount);
                         
                         return false;
                     }
@@ -208,7 +208,7 @@ namespace ExportTasks
             {
                 ExportApi.ExportHooks.Wziv9Z();
                 
-                System.Collections.Generic.IList<ExportApi.__n789f1b275dc53330be0a46bc> versions = await this.tf.SLiTX();
+                System.Collections.Generic.IList<ExportApi.ExportVersion> versions = await this.tf.SLiTX();
                 // The file type is Binary when any versions exist and Ascii when there are none.
                 // HasChanges is then derived from this type.
                 this.y0wycZ = versions.Count > 0 ? SharePointListExporter.FileType.Binary : SharePointListExporter.FileType.Ascii;
@@ -226,8 +226,8 @@ namespace ExportTasks
                         await PrepareAsync();
                     }
                     
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.rq);
-                    System.Threading.Interlocked.Increment(ref this.ti.crz.rm);
+                    System.Threading.Interlocked.Increment(ref this.ti.crz.CompletedTally);
+                    System.Threading.Interlocked.Increment(ref this.ti.crz.ProcessedTally);
                     this.ResultInfo.ahe = App.Resources.StringTable.ReadText279();
                 }
                 else
@@ -456,15 +456,15 @@ namespace ExportTasks
                     FileSystem.LongPathFile2.CreateDirectory(System.IO.Path.Combine(this.exportFolder, this.SessionGuid.ToString()));
                 }
                 
-                System.Collections.Generic.IList<ExportApi.__n83302287f30a7d48302e88c3> attachments = await this.tf.__nfc0d25438ea2676ecba47270();
+                System.Collections.Generic.IList<ExportApi.ExportAttachment> attachments = await this.tf.__nfc0d25438ea2676ecba47270();
 
                 // The expected-download counter is raised by the whole batch up front, before any
                 // download starts.
-                System.Threading.Interlocked.Add(ref this.ti.HvrGvZ.yk, attachments.Count);
+                System.Threading.Interlocked.Add(ref this.ti.HvrGvZ.QueuedTally, attachments.Count);
                 
                 // Downloads run one after another. An exception in any one ends the loop, so the
                 // remaining attachments are not downloaded, and the item is marked failed.
-                foreach(ExportApi.__n83302287f30a7d48302e88c3 attachment in attachments)
+                foreach(ExportApi.ExportAttachment attachment in attachments)
                 {
                     this.HasVersions = true;
                     AttachmentDownloader downloader = new AttachmentDownloader(attachment, this.tf, this, this.exportFolder);

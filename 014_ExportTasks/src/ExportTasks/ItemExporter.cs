@@ -115,7 +115,7 @@ namespace ExportTasks
 
 				if(settings.csg)
 				{
-					Dictionary<ExportContext2, FieldCellValue> fieldMap = exportTask.IsInitialExport ? (await LoadFieldDefinitionsAsync()) : (new Dictionary<ExportContext2, FieldCellValue>());
+					Dictionary<FieldKey, FieldCellValue> fieldMap = exportTask.IsInitialExport ? (await LoadFieldDefinitionsAsync()) : (new Dictionary<FieldKey, FieldCellValue>());
 					await ProcessFieldMapAsync(fieldMap);
 				}
 			}
@@ -263,7 +263,7 @@ namespace ExportTasks
 							// handler, so the later version is lost.
 							records.Add(versionEntry.Value, fields);
 
-							Interlocked.Increment(ref exporter.ItemDataRecord.xr);
+							Interlocked.Increment(ref exporter.ItemDataRecord.RowCount);
 							fields = null;
 							versionValues = null;
 						}
@@ -448,7 +448,7 @@ namespace ExportTasks
 		/// Walks the file versions in step with the column's own version list, keeping versionIndex
 		/// pointing at the column version that matches the current file version.
 		/// </summary>
-		void AddColumnVersions(Pelvera.SharePoint.Core.ListManagement.Lists lists, XmlNode versionNodes, string listUrl, ExportBatch batch, ExportContext2 column)
+		void AddColumnVersions(Pelvera.SharePoint.Core.ListManagement.Lists lists, XmlNode versionNodes, string listUrl, ExportBatch batch, FieldKey column)
 		{
 			// The date column is already added by AddDateFieldAsync and is skipped here.
 			if (column.d6vDpZ() == StringTable.ReadText003())
@@ -464,7 +464,7 @@ namespace ExportTasks
 					fieldAttribute = StringTable.ReadText005();
 				}
 
-				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollection(lists, session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), listUrl, fieldAttribute);
+				XmlNode fieldVersions = Pelvera.SharePoint.Core.ListManagement.ListsHelper.GetVersionCollectionAsync(lists, session.xmaZdZ().__n75d6f53eed260574c386292f().ToString(), listUrl, fieldAttribute).GetAwaiter().GetResult();
 				if (fieldVersions == null)
 				{
 					return;
@@ -596,7 +596,7 @@ namespace ExportTasks
 		/// Adds one column value for one file version and returns the adjusted index. A record is
 		/// always added, with an empty FolderName when no column version matches.
 		/// </summary>
-		async Task<int> AddVersionFieldAsync(XmlElement versionElement, XmlNode versionNodes, ExportContext2 fieldKey, string fieldAttribute, int versionIndex, ExportBatch batch)
+		async Task<int> AddVersionFieldAsync(XmlElement versionElement, XmlNode versionNodes, FieldKey fieldKey, string fieldAttribute, int versionIndex, ExportBatch batch)
 		{
 			try
 			{
@@ -685,7 +685,7 @@ namespace ExportTasks
 		{
 			try
 			{
-				string metadataFile = System.IO.Path.Combine(SharePointListExporter.aOcIAZ, string.Concat(UniqueIdGenerator.GenerateUniqueId(), StringTable.ќ(), SharePointListExporter.TaskSettings.Metadata.MetadataFileFormat));
+				string metadataFile = System.IO.Path.Combine(SharePointListExporter.TempFolder, string.Concat(UniqueIdGenerator.GenerateUniqueId(), StringTable.ќ(), SharePointListExporter.TaskSettings.Metadata.MetadataFileFormat));
 
 				this.spreadsheetWriter = new SpreadsheetWriter2(metadataFile);
 
@@ -733,7 +733,7 @@ namespace ExportTasks
 		/// used; if formatting throws, the raw text, or whatever was built before the error, is
 		/// returned.
 		/// </summary>
-		string FormatFieldValue(ExportContext2 field, FieldCellValue cellValue)
+		string FormatFieldValue(FieldKey field, FieldCellValue cellValue)
 		{
 			string result = cellValue.RawText;
 			string valueText = cellValue.ValueText;
@@ -759,7 +759,7 @@ namespace ExportTasks
 					}
 					else if (string.Equals(field.d6vDpZ(), StringTable.DecodeAt33358Len38(), StringComparison.InvariantCultureIgnoreCase)
 						|| string.Equals(field.d6vDpZ(), StringTable.DecodeAt32464Len36(), StringComparison.InvariantCultureIgnoreCase)
-						|| field.vSjSN() == (int)Microsoft.SharePoint.Client.FieldType.DateTime)
+						|| field.vSjSN() == Microsoft.SharePoint.Client.FieldType.DateTime)
 					{
 						Pelvera.SPListX.Exporting.Model.MetadataFormats dateFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
 						if (dateFormat != null && !string.IsNullOrEmpty(dateFormat.customFormat))
@@ -816,7 +816,7 @@ namespace ExportTasks
 						TermPathMetadata termPath = new TermPathMetadata(field, result, exportTask.LogId);
 						result = termPath.Resolve();
 					}
-					else if (field.vSjSN() == (int)Microsoft.SharePoint.Client.FieldType.MultiChoice)
+					else if (field.vSjSN() == Microsoft.SharePoint.Client.FieldType.MultiChoice)
 					{
 						Pelvera.SPListX.Exporting.Model.MetadataFormats choiceFormat = MetadataResolver.FindCustomFormat(field.ytPx1Z(), field.__n78998f793778bde12540f073());
 						if (choiceFormat != null && !string.IsNullOrEmpty(choiceFormat.customFormat))
@@ -895,7 +895,7 @@ namespace ExportTasks
 
 				if (LongPathFile.FileExists(this.metadataFilePath))
 				{
-					LongPathFile.JDuol(this.metadataFilePath, out moveError);
+					LongPathFile.TryDeleteFile(this.metadataFilePath, out moveError);
 				}
 
 				if (string.IsNullOrWhiteSpace(moveError))
@@ -924,7 +924,7 @@ namespace ExportTasks
 		internal ExportSession MetadataWriter { get { return this.metadataWriter; } }
 		internal bool ExportCompleted { get { return this.exportTask.HasChanges; } }
 
-		async Task<Dictionary<ExportContext2, FieldCellValue>> LoadFieldDefinitionsAsync()
+		async Task<Dictionary<FieldKey, FieldCellValue>> LoadFieldDefinitionsAsync()
 		{
 			try
 			{
@@ -936,13 +936,13 @@ namespace ExportTasks
 					ex.Message);
 			}
 
-			return new Dictionary<ExportContext2, FieldCellValue>();
+			return new Dictionary<FieldKey, FieldCellValue>();
 		}
 		/// <summary>
 		/// Builds the item's single record from the extra columns, permission columns and formatted
 		/// field values, and queues it.
 		/// </summary>
-		private async Task ProcessFieldMapAsync(Dictionary<ExportContext2, FieldCellValue> fieldMap)
+		private async Task ProcessFieldMapAsync(Dictionary<FieldKey, FieldCellValue> fieldMap)
 		{
 			try
 			{
@@ -1066,7 +1066,7 @@ namespace ExportTasks
 
 				// Counted before sending, unlike BuildItemRecordsAsync, which counts each version
 				// as it is built.
-				Interlocked.Increment(ref exporter.ItemDataRecord.xr);
+				Interlocked.Increment(ref exporter.ItemDataRecord.RowCount);
 				await exporter.MetadataInputQueue.SendAsync(new Tuple<Dictionary<string, Dictionary<string, string>>, ItemExporter>(records, this)).ConfigureAwait(false);
 
 				#region Nullify Object

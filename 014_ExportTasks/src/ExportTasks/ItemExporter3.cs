@@ -17,7 +17,7 @@ using Pelvera.SPListX;
 
 namespace ExportTasks
 {
-    internal sealed class ItemExporter3 : ExportTaskBase
+    internal sealed partial class ItemExporter3 : ExportTaskBase
     {
         private string fileServerUrl;
         private bool canWrite;
@@ -59,8 +59,8 @@ namespace ExportTasks
             {
                 if (SourceFile != null)
                 {
-                    ResultInfo.Status = ItemExportStatus.Successful;
-                    RecordData.RetryCount = 0;
+                    ResultInfo.Revision = ItemExportStatus.Successful;
+                    RecordData.Level = 0;
 
                     ResultInfo.Size = await SourceFile.GetSizeAsync();
                     // Destination starts as the source key and is replaced later during
@@ -75,26 +75,26 @@ namespace ExportTasks
                     // totals below are still increased for it.
                     if (string.IsNullOrEmpty(FileKey))
                     {
-                        ResultInfo.Status = ItemExportStatus.Error;
-                        RecordData.Status = ItemExportStatus.Error;
+                        ResultInfo.Revision = ItemExportStatus.Error;
+                        RecordData.Revision = ItemExportStatus.Error;
 
-                        Interlocked.Increment(ref ListExporter.Counters.Errors);
+                        Interlocked.Increment(ref ListExporter.Statistics.ErrorCount);
                     }
 
                     Uri webUri = new Uri(SourceFile.GetList().GetWeb().GetUrl());
                     SourceAddress = UrlConverter.Normalize(webUri, await SourceFile.GetUrlAsync());
                     Author = SourceFile.GetAuthor();
 
-                    Interlocked.Increment(ref Settings.ActionRecordProperty.Count);
-                    Interlocked.Increment(ref Settings.ItemDataRecord.Total);
+                    Interlocked.Increment(ref Settings.ActionRecordProperty.ItemCount);
+                    Interlocked.Increment(ref Settings.ItemDataRecord.ItemTotal);
                     // TotalSize adds the size reported by the source, before any download.
                     Interlocked.Add(ref Settings.ItemDataRecord.TotalSize, ResultInfo.Size);
                 }
             }
             catch (Exception ex)
             {
-                ResultInfo.Status = ItemExportStatus.Error;
-                RecordData.Status = ItemExportStatus.Error;
+                ResultInfo.Revision = ItemExportStatus.Error;
+                RecordData.Revision = ItemExportStatus.Error;
 
                 ResultInfo.Action = StringTable.ReadText272();
                 ResultInfo.Message = ex.Message;
@@ -115,19 +115,19 @@ namespace ExportTasks
             string fileUrl = await SourceFile.GetUrlAsync();
             if (string.IsNullOrEmpty(fileUrl))
             {
-                ResultInfo.Status = ItemExportStatus.Error;
-                RecordData.Status = ItemExportStatus.Error;
+                ResultInfo.Revision = ItemExportStatus.Error;
+                RecordData.Revision = ItemExportStatus.Error;
             }
 
             try
             {
                 if (Settings.CurrentItem.Options.ImportFolderStructureOnly)
                 {
-                    ResultInfo.Status = ItemExportStatus.Deactivated;
+                    ResultInfo.Revision = ItemExportStatus.Deactivated;
                     ResultInfo.Action = StringTable.ReadText329();
 
-                    Interlocked.Increment(ref ListExporter.Counters.Skipped);
-                    Interlocked.Increment(ref ExportSettings.ItemDataRecord.Skipped);
+                    Interlocked.Increment(ref ListExporter.Statistics.SkippedTally);
+                    Interlocked.Increment(ref ExportSettings.ItemDataRecord.SkippedCount);
                     return false;
                 }
                 else if (Settings.CurrentItem.Options.ImportTopLevelOnly)
@@ -149,21 +149,21 @@ namespace ExportTasks
 
                         if (Settings.CurrentItem.AbsoluteUrl != topLevelDocPathToCompare)
                         {
-                            ResultInfo.Status = ItemExportStatus.Deactivated;
+                            ResultInfo.Revision = ItemExportStatus.Deactivated;
                             ResultInfo.Action = StringTable.ReadText329();
 
-                            Interlocked.Increment(ref ListExporter.Counters.Skipped);
-                            Interlocked.Increment(ref ExportSettings.ItemDataRecord.Skipped);
+                            Interlocked.Increment(ref ListExporter.Statistics.SkippedTally);
+                            Interlocked.Increment(ref ExportSettings.ItemDataRecord.SkippedCount);
                             return false;
                         }
                     }
                     else if ((await SourceFile.GetList().GetUrlAsync()) != topLevelDocPathToCompare)
                     {
-                        ResultInfo.Status = ItemExportStatus.Deactivated;
+                        ResultInfo.Revision = ItemExportStatus.Deactivated;
                         ResultInfo.Action = StringTable.ReadText329();
 
-                        Interlocked.Increment(ref ListExporter.Counters.Skipped);
-                        Interlocked.Increment(ref ExportSettings.ItemDataRecord.Skipped);
+                        Interlocked.Increment(ref ListExporter.Statistics.SkippedTally);
+                        Interlocked.Increment(ref ExportSettings.ItemDataRecord.SkippedCount);
                         return false;
                     }
                 }
@@ -185,7 +185,7 @@ namespace ExportTasks
 
                 if ((SharePointListExporter.TaskSettings.ItemMetadataRules.Count > 0) && SharePointListExporter.TaskSettings.ItemRuleSettings.ApplyExportCondition)
                 {
-                    ExportMetadataRule filter = new ExportMetadataRule(SourceFile, StatisticsData, ListExporter, Settings.RuleExporterProperty.Rules);
+                    ItemMetadataRule filter = new ItemMetadataRule(SourceFile, StatisticsData, ListExporter, Settings.RuleExporterProperty.ItemRules);
 
                     // A rule that does not apply to the file falls through and the file is
                     // exported. Only an applicable rule can deny it.
@@ -197,12 +197,12 @@ namespace ExportTasks
                         }
                         else
                         {
-                            ResultInfo.Status = ItemExportStatus.Deactivated;
-                            RecordData.Status = ItemExportStatus.Deactivated;
+                            ResultInfo.Revision = ItemExportStatus.Deactivated;
+                            RecordData.Revision = ItemExportStatus.Deactivated;
 
                             ResultInfo.Action = StringTable.ReadText330();
-                            Interlocked.Increment(ref ListExporter.Counters.Skipped);
-                            Interlocked.Increment(ref ExportSettings.ItemDataRecord.Skipped);
+                            Interlocked.Increment(ref ListExporter.Statistics.SkippedTally);
+                            Interlocked.Increment(ref ExportSettings.ItemDataRecord.SkippedCount);
                             return false;
                         }
                     }
@@ -210,8 +210,8 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                ResultInfo.Status = ItemExportStatus.Error;
-                RecordData.Status = ItemExportStatus.Error;
+                ResultInfo.Revision = ItemExportStatus.Error;
+                RecordData.Revision = ItemExportStatus.Error;
 
                 ResultInfo.Action = StringTable.ReadText272();
                 ResultInfo.Message = ex.Message;
@@ -252,8 +252,8 @@ namespace ExportTasks
                     {
                         // Without content export the item is counted as exported, but no file is
                         // written.
-                        Interlocked.Increment(ref ListExporter.Counters.Exported);
-                        Interlocked.Increment(ref ListExporter.Counters.Processed);
+                        Interlocked.Increment(ref ListExporter.Statistics.CompletedTally);
+                        Interlocked.Increment(ref ListExporter.Statistics.ProcessedTally);
                         ResultInfo.Action = StringTable.ReadText279();
                     }
                 }
@@ -264,8 +264,8 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                ResultInfo.Status = ItemExportStatus.Error;
-                RecordData.Status = ItemExportStatus.Error;
+                ResultInfo.Revision = ItemExportStatus.Error;
+                RecordData.Revision = ItemExportStatus.Error;
 
                 ResultInfo.Action = StringTable.ReadText272();
                 ResultInfo.Message = ex.Message;
@@ -308,8 +308,8 @@ namespace ExportTasks
 
                 if (string.IsNullOrWhiteSpace(fileServerUrl) || string.IsNullOrWhiteSpace(listUrl))
                 {
-                    ResultInfo.Status = ItemExportStatus.Error;
-                    RecordData.Status = ItemExportStatus.Error;
+                    ResultInfo.Revision = ItemExportStatus.Error;
+                    RecordData.Revision = ItemExportStatus.Error;
 
                     ResultInfo.Action = StringTable.ReadText272();
                     ResultInfo.Message = StringTable.DecodeAt10148Len70();
@@ -360,8 +360,8 @@ namespace ExportTasks
                     }
                     catch (Exception ex)
                     {
-                        ResultInfo.Status = ItemExportStatus.Error;
-                        RecordData.Status = ItemExportStatus.Error;
+                        ResultInfo.Revision = ItemExportStatus.Error;
+                        RecordData.Revision = ItemExportStatus.Error;
 
                         ResultInfo.Action = StringTable.ReadText272();
                         ResultInfo.Message = ex.Message;
@@ -566,8 +566,8 @@ namespace ExportTasks
                 }
                 catch (Exception ex)
                 {
-                    ResultInfo.Status = ItemExportStatus.Error;
-                    RecordData.Status = ItemExportStatus.Error;
+                    ResultInfo.Revision = ItemExportStatus.Error;
+                    RecordData.Revision = ItemExportStatus.Error;
 
                     ResultInfo.Action = StringTable.ReadText272();
                     ResultInfo.Message = ex.Message;
@@ -577,8 +577,8 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                ResultInfo.Status = ItemExportStatus.Error;
-                RecordData.Status = ItemExportStatus.Error;
+                ResultInfo.Revision = ItemExportStatus.Error;
+                RecordData.Revision = ItemExportStatus.Error;
 
                 ResultInfo.Action = StringTable.ReadText272();
                 ResultInfo.Message = ex.Message;
@@ -620,8 +620,8 @@ namespace ExportTasks
                         // item is marked as an error and nothing is written.
                         if (SharePointListExporter.TaskSettings.FileOptions.FileMaskingOption && !ExportContext.MatchesFileMask(targetFilePath))
                         {
-                            ResultInfo.Status = ItemExportStatus.Error;
-                            RecordData.Status = ItemExportStatus.Error;
+                            ResultInfo.Revision = ItemExportStatus.Error;
+                            RecordData.Revision = ItemExportStatus.Error;
 
                             ResultInfo.Action = StringTable.ReadText272();
                             ResultInfo.Message = StringTable.ReadText264();
@@ -631,8 +631,8 @@ namespace ExportTasks
 
                         if (SharePointListExporter.TaskSettings.FileOptions.FileOverWriteOption)
                         {
-                            ResultInfo.Status = ItemExportStatus.Overwrited;
-                            RecordData.Status = ItemExportStatus.Overwrited;
+                            ResultInfo.Revision = ItemExportStatus.Overwrited;
+                            RecordData.Revision = ItemExportStatus.Overwrited;
 
                             ResultInfo.Action = StringTable.ReadText260();
                             ResultInfo.Message = "";
@@ -647,12 +647,12 @@ namespace ExportTasks
                         // Processed and Exported are counted as soon as the stream is open, before
                         // any bytes arrive. A download that fails later is still included in these
                         // counters.
-                        Interlocked.Increment(ref ListExporter.Counters.Processed);
-                        Interlocked.Increment(ref ListExporter.Counters.Exported);
+                        Interlocked.Increment(ref ListExporter.Statistics.ProcessedTally);
+                        Interlocked.Increment(ref ListExporter.Statistics.CompletedTally);
 
                         if (Settings.SourceItem.Type == SharePointListExporter.ItemType.Item)
                         {
-                            Interlocked.Add(ref ListExporter.ItemCounters.TotalSize, ResultInfo.Size);
+                            Interlocked.Add(ref ListExporter.HvrGvZ.TotalByteCount, ResultInfo.Size);
                         }
 
                         try
@@ -671,8 +671,8 @@ namespace ExportTasks
                                     }
                                     else
                                     {
-                                        ResultInfo.Status = ItemExportStatus.Error;
-                                        RecordData.Status = ItemExportStatus.Error;
+                                        ResultInfo.Revision = ItemExportStatus.Error;
+                                        RecordData.Revision = ItemExportStatus.Error;
 
                                         ResultInfo.Action = StringTable.ReadText272();
                                         ResultInfo.Message = StringTable.ReadText268();
@@ -688,8 +688,8 @@ namespace ExportTasks
                                 }
                                 else
                                 {
-                                    ResultInfo.Status = ItemExportStatus.Error;
-                                    RecordData.Status = ItemExportStatus.Error;
+                                    ResultInfo.Revision = ItemExportStatus.Error;
+                                    RecordData.Revision = ItemExportStatus.Error;
 
                                     ResultInfo.Action = StringTable.ReadText272();
                                     ResultInfo.Message = StringTable.ReadText268();
@@ -712,8 +712,8 @@ namespace ExportTasks
                                         }
                                         else
                                         {
-                                            ResultInfo.Status = ItemExportStatus.Error;
-                                            RecordData.Status = ItemExportStatus.Error;
+                                            ResultInfo.Revision = ItemExportStatus.Error;
+                                            RecordData.Revision = ItemExportStatus.Error;
 
                                             ResultInfo.Action = StringTable.ReadText272();
                                             ResultInfo.Message = StringTable.ReadText268();
@@ -734,8 +734,8 @@ namespace ExportTasks
                                         }
                                         else
                                         {
-                                            ResultInfo.Status = ItemExportStatus.Error;
-                                            RecordData.Status = ItemExportStatus.Error;
+                                            ResultInfo.Revision = ItemExportStatus.Error;
+                                            RecordData.Revision = ItemExportStatus.Error;
 
                                             ResultInfo.Action = StringTable.ReadText272();
                                             ResultInfo.Message = StringTable.ReadText268();
@@ -749,8 +749,8 @@ namespace ExportTasks
                         }
                         catch (Exception ex)
                         {
-                            ResultInfo.Status = ItemExportStatus.Error;
-                            RecordData.Status = ItemExportStatus.Error;
+                            ResultInfo.Revision = ItemExportStatus.Error;
+                            RecordData.Revision = ItemExportStatus.Error;
 
                             ResultInfo.Action = StringTable.ReadText272();
                             ResultInfo.Message = ex.Message;
@@ -761,7 +761,7 @@ namespace ExportTasks
 
                     // Size tracking, usage recording and date retention run only when no step
                     // above set Error. A skipped item (canWrite false) never reaches this block.
-                    if (ResultInfo.Status != ItemExportStatus.Error)
+                    if (ResultInfo.Revision != ItemExportStatus.Error)
                     {
                         // The limit guard and the total-size counter use the size on disk, while
                         // ExportedSize uses the size reported by the source. The two can differ.
@@ -772,9 +772,9 @@ namespace ExportTasks
                         UsageTracker.Record(ListExporter.SiteUrl, ListExporter.ListName, (double)fileSize, 1d, ((TaskBase)SharePointListExporter.TaskSettings).GetTaskName());
                         UsageTracker.End();
 
-                        Interlocked.Increment(ref Settings.ItemDataRecord.Exported);
+                        Interlocked.Increment(ref Settings.ItemDataRecord.RowCount);
                         Interlocked.Add(ref Settings.ItemDataRecord.ExportedSize, ResultInfo.Size);
-                        Interlocked.Add(ref ListExporter.Counters.TotalSize, fileSize);
+                        Interlocked.Add(ref ListExporter.Statistics.TotalByteCount, fileSize);
 
                         RetainFileDates(targetFilePath, LocaleId, SourceFile.GetModified(), SourceFile.GetCreated(), LogGuid);
                     }
@@ -786,8 +786,8 @@ namespace ExportTasks
             }
             catch (UnauthorizedAccessException ex)
             {
-                ResultInfo.Status = ItemExportStatus.Error;
-                RecordData.Status = ItemExportStatus.Error;
+                ResultInfo.Revision = ItemExportStatus.Error;
+                RecordData.Revision = ItemExportStatus.Error;
 
                 ResultInfo.Action = StringTable.ReadText272();
                 ResultInfo.Message = StringTable.ReadText273();
@@ -796,8 +796,8 @@ namespace ExportTasks
             }
             catch (IOException ex)
             {
-                ResultInfo.Status = ItemExportStatus.Error;
-                RecordData.Status = ItemExportStatus.Error;
+                ResultInfo.Revision = ItemExportStatus.Error;
+                RecordData.Revision = ItemExportStatus.Error;
 
                 ResultInfo.Action = StringTable.ReadText272();
                 ResultInfo.Message = StringTable.ReadText275();
@@ -806,8 +806,8 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                ResultInfo.Status = ItemExportStatus.Error;
-                RecordData.Status = ItemExportStatus.Error;
+                ResultInfo.Revision = ItemExportStatus.Error;
+                RecordData.Revision = ItemExportStatus.Error;
 
                 ResultInfo.Action = StringTable.ReadText272();
                 ResultInfo.Message = ex.Message;
@@ -875,11 +875,11 @@ namespace ExportTasks
                                 result.IsEnabled = false;
 
                                 ResultInfo.Action = StringTable.ReadText259();
-                                ResultInfo.Status = ItemExportStatus.Deactivated;
-                                RecordData.Status = ItemExportStatus.Successful;
+                                ResultInfo.Revision = ItemExportStatus.Deactivated;
+                                RecordData.Revision = ItemExportStatus.Successful;
 
-                                Interlocked.Increment(ref Settings.ItemDataRecord.Skipped);
-                                Interlocked.Increment(ref ListExporter.Counters.Skipped);
+                                Interlocked.Increment(ref Settings.ItemDataRecord.SkippedCount);
+                                Interlocked.Increment(ref ListExporter.Statistics.SkippedTally);
                             }
                         }
                         else
@@ -887,11 +887,11 @@ namespace ExportTasks
                             result.IsEnabled = false;
 
                             ResultInfo.Action = StringTable.ReadText259();
-                            ResultInfo.Status = ItemExportStatus.Deactivated;
-                            RecordData.Status = ItemExportStatus.Successful;
+                            ResultInfo.Revision = ItemExportStatus.Deactivated;
+                            RecordData.Revision = ItemExportStatus.Successful;
 
-                            Interlocked.Increment(ref Settings.ItemDataRecord.Skipped);
-                            Interlocked.Increment(ref ListExporter.Counters.Skipped);
+                            Interlocked.Increment(ref Settings.ItemDataRecord.SkippedCount);
+                            Interlocked.Increment(ref ListExporter.Statistics.SkippedTally);
                         }
                     }
                 }
@@ -910,30 +910,30 @@ namespace ExportTasks
                                 {
                                     ResultInfo.Action = StringTable.ReadText260();
 
-                                    ResultInfo.Status = ItemExportStatus.Successful;
-                                    RecordData.Status = ItemExportStatus.Successful;
+                                    ResultInfo.Revision = ItemExportStatus.Successful;
+                                    RecordData.Revision = ItemExportStatus.Successful;
                                 }
                                 else if (val.IsUpdateMode)
                                 {
                                     result.IsEnabled = false;
                                     ResultInfo.Action = StringTable.DecodeAt31048Len128();
 
-                                    ResultInfo.Status = ItemExportStatus.Error;
-                                    RecordData.Status = ItemExportStatus.Error;
+                                    ResultInfo.Revision = ItemExportStatus.Error;
+                                    RecordData.Revision = ItemExportStatus.Error;
 
-                                    Interlocked.Increment(ref Settings.ItemDataRecord.Skipped);
-                                    Interlocked.Increment(ref ListExporter.Counters.Skipped);
+                                    Interlocked.Increment(ref Settings.ItemDataRecord.SkippedCount);
+                                    Interlocked.Increment(ref ListExporter.Statistics.SkippedTally);
                                 }
                                 else
                                 {
                                     result.IsEnabled = false;
                                     ResultInfo.Action = StringTable.DecodeAt28770Len78();
 
-                                    ResultInfo.Status = ItemExportStatus.Deactivated;
-                                    RecordData.Status = ItemExportStatus.Successful;
+                                    ResultInfo.Revision = ItemExportStatus.Deactivated;
+                                    RecordData.Revision = ItemExportStatus.Successful;
 
-                                    Interlocked.Increment(ref Settings.ItemDataRecord.Skipped);
-                                    Interlocked.Increment(ref ListExporter.Counters.Skipped);
+                                    Interlocked.Increment(ref Settings.ItemDataRecord.SkippedCount);
+                                    Interlocked.Increment(ref ListExporter.Statistics.SkippedTally);
                                 }
                             }
                         }
@@ -941,8 +941,8 @@ namespace ExportTasks
                         {
                             ResultInfo.Action = StringTable.ReadText260();
 
-                            ResultInfo.Status = ItemExportStatus.Overwrited;
-                            RecordData.Status = ItemExportStatus.Overwrited;
+                            ResultInfo.Revision = ItemExportStatus.Overwrited;
+                            RecordData.Revision = ItemExportStatus.Overwrited;
                         }
                     }
                 }

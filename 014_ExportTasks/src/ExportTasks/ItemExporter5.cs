@@ -7,9 +7,9 @@ using FileSystem;
 
 namespace ExportTasks
 {
-    internal sealed class ItemExporter5 : ExportTaskBase
+    internal sealed partial class ItemExporter5 : ExportTaskBase
     {
-        internal ItemExporter5(ExportApi.IListContext context, SharePointListExporter exporter, string path, ItemExporter6 settings, ExportApi.IListItem listItem) : base(context, exporter, path, settings, listItem)
+        internal ItemExporter5(ExportApi.ExportFile context, SharePointListExporter exporter, string path, ItemExporter6 settings, ExportApi.IListItem listItem) : base(context, exporter, path, settings, listItem)
         {
             TargetPath = string.Empty;
         }
@@ -18,8 +18,8 @@ namespace ExportTasks
         {
             try
             {
-                this.ResultInfo.Status = 1;
-                this.RecordData.State = 1;
+                this.ResultInfo.Revision = 1;
+                this.RecordData.Revision = 1;
                 this.Destination = this.SourceKey;
                 SourceItem = await ListItem.GetExportItemAsync();
                 // An empty key marks the item as failed but does not stop initialization;
@@ -28,9 +28,9 @@ namespace ExportTasks
                 FileKey = Converters.UrlHelper.BuildKey(this.SourceItem.GetServerRelativeUrl());
                 if (string.IsNullOrEmpty(FileKey))
                 {
-                    this.ResultInfo.Status = (-1);
-                    this.RecordData.Status = (-1);
-                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.FailedCount);
+                    this.ResultInfo.Revision = (-1);
+                    this.RecordData.Revision = (-1);
+                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.ErrorCount);
                 }
                 SourceAddress = Converters.UrlHelper.BuildKey(new System.Uri(ListItem.GetParentList().GetWeb().GetUrl()), SourceItem.GetServerRelativeUrl());
                 CurrentItemName = SourceItem.GetName();
@@ -38,13 +38,13 @@ namespace ExportTasks
                 // Status and State are both set to 1 above, but the failure paths set Status, so
                 // State keeps its initial value on error.
                 Author = StringTable.DecodeAt17742Len6();
-                System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.ScannedCount);
+                System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.ItemTotal);
                 this.HasChanges = true;
             }
             catch (System.Exception ex)
             {
-                this.ResultInfo.Status = (-1);
-                this.RecordData.Status = (-1);
+                this.ResultInfo.Revision = (-1);
+                this.RecordData.Revision = (-1);
                 this.ResultInfo.Message = StringTable.ReadText370();
                 this.ResultInfo.ErrorMessage = ex.Message;
                 Diagnostics2.DiagnosticLogger.GetInstance().WriteError(LogGuid, StringTable.DecodeAt16540Len28(), StringTable.ReadText332(), new string[] { ex.Message });
@@ -61,8 +61,8 @@ namespace ExportTasks
             }
             if (string.IsNullOrEmpty(FileKey))
             {
-                this.ResultInfo.Status = (-1);
-                this.RecordData.Status = (-1);
+                this.ResultInfo.Revision = (-1);
+                this.RecordData.Revision = (-1);
             }
             bool canExport = true;
             try
@@ -70,9 +70,9 @@ namespace ExportTasks
                 // "import only top level" case - skip this item
                 if (this.Settings.CurrentItem.Options.ImportTopLevelOnly)
                 {
-                    this.ResultInfo.Status = 0;
+                    this.ResultInfo.Revision = 0;
                     this.ResultInfo.Message = (StringTable.ReadText329());
-                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedCount);
+                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedTally);
                     return false;
                 } 
 
@@ -80,9 +80,9 @@ namespace ExportTasks
                 // then skip this item
                 if (!this.Settings.CurrentItem.Options.ImportTopLevelOnly && !this.Settings.CurrentItem.Options.ImportWithFolderStructure && !this.Settings.CurrentItem.Options.ImportFolderStructureOnly && !this.Settings.CurrentItem.Options.DoNotImportAnyContent)
                 {
-                    this.ResultInfo.Status = 0;
+                    this.ResultInfo.Revision = 0;
                     this.ResultInfo.Message = (StringTable.ReadText329());
-                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedCount);
+                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedTally);
                     return false;
                 }
                 // For folders, if Create Root Folder option is unchecked - skip this Task when the item has no relative path
@@ -99,9 +99,9 @@ namespace ExportTasks
                     }
                     if (string.IsNullOrEmpty(GetRelativeUrl(SourceItem.GetServerRelativeUrl())))
                     {
-                        this.ResultInfo.Status = 0;
+                        this.ResultInfo.Revision = 0;
                         this.ResultInfo.Message = (StringTable.DecodeAt16002Len64());
-                        System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedCount);
+                        System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedTally);
                         return false;
                     }
                 }
@@ -121,14 +121,14 @@ namespace ExportTasks
                     // parents being checked before their children.
                     if (this.Settings.ExtraColumnsList.Any(itemPath.Equals))
                     {
-                        this.ResultInfo.Status = 0;
+                        this.ResultInfo.Revision = 0;
                         this.ResultInfo.Message = (StringTable.ReadText330());
                         this.Settings.ExtraColumnsList.Add(SourceItem.GetServerRelativeUrl());
-                        System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedCount);
+                        System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedTally);
                         return false;
                     } 
 
-                    MetadataRuleExporter3 ruleExporter = new MetadataRuleExporter3(SourceItem, ListItem, ruleResult, Connection, Settings.RuleExporterProperty.Rules);
+                    MetadataRuleExporter3 ruleExporter = new MetadataRuleExporter3(SourceItem, ListItem, ruleResult, Connection, Settings.RuleExporterProperty.FolderRules);
 
                     // When no rule matches, the folder is exported. Only a matching rule whose
                     // ExportRuleAsync returns false excludes it.
@@ -141,10 +141,10 @@ namespace ExportTasks
                         }
                         else
                         {
-                            this.ResultInfo.Status = 0;
+                            this.ResultInfo.Revision = 0;
                             this.ResultInfo.Message = (StringTable.ReadText330());
                             this.Settings.ExtraColumnsList.Add(SourceItem.GetServerRelativeUrl());
-                            System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedCount);
+                            System.Threading.Interlocked.Increment(ref this.Connection.Statistics.SkippedTally);
                             return false;
                         }
                     }
@@ -155,8 +155,8 @@ namespace ExportTasks
             }
             catch (System.Exception ex)
             {
-                this.ResultInfo.Status = (-1);
-                this.RecordData.Status = (-1);
+                this.ResultInfo.Revision = (-1);
+                this.RecordData.Revision = (-1);
                 this.ResultInfo.Message = (StringTable.ReadText370());
                 this.ResultInfo.ErrorMessage = ex.Message;
                 Diagnostics2.DiagnosticLogger.GetInstance().WriteError(LogGuid, StringTable.DecodeAt16540Len28(), StringTable.ReadText331(), new string[] { ex.Message });
@@ -178,16 +178,16 @@ namespace ExportTasks
                 else
                 {
                     this.ResultInfo.Message = (StringTable.ReadText279());
-                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.CompletedCount);
-                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.ProcessedCount);
+                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.CompletedTally);
+                    System.Threading.Interlocked.Increment(ref this.Connection.Statistics.ProcessedTally);
                 }
 
                 UpdateVersionCache();
             }
             catch (System.Exception ex)
             {
-                this.ResultInfo.Status = (-1);
-                this.RecordData.Status = (-1);
+                this.ResultInfo.Revision = (-1);
+                this.RecordData.Revision = (-1);
                 this.ResultInfo.Message = (StringTable.ReadText370());
                 this.ResultInfo.ErrorMessage = ex.Message;
                 Diagnostics2.DiagnosticLogger.GetInstance().WriteError(LogGuid, StringTable.DecodeAt16540Len28(), StringTable.ReadText328(), new string[] { ex.Message });
@@ -197,7 +197,7 @@ namespace ExportTasks
                 // The run result is overwritten by every folder task. The last task to finish
                 // decides it, in priority order: could-not-continue, then cancellation, then the
                 // evaluation limit, then complete.
-                if (!this.Connection.CanContinue)
+                if (!this.Connection.CanProceed)
                 {
                     this.Connection.Result = SharePointListExporter.ExportResult.CouldntContinue;
                 }
@@ -292,16 +292,16 @@ namespace ExportTasks
             }
             catch (System.UnauthorizedAccessException ex)
             {
-                this.ResultInfo.Status = (-1);
-                this.RecordData.Status = (-1);
+                this.ResultInfo.Revision = (-1);
+                this.RecordData.Revision = (-1);
                 this.ResultInfo.Message = (StringTable.ReadText370());
                 this.ResultInfo.ErrorMessage = StringTable.DecodeAt14594Len254();
                 Diagnostics2.DiagnosticLogger.GetInstance().WriteError(LogGuid, StringTable.DecodeAt16540Len28(), StringTable.ReadText002(), new string[] { ex.Message });
             }
             catch (System.Exception ex)
             {
-                this.ResultInfo.Status = (-1);
-                this.RecordData.Status = (-1);
+                this.ResultInfo.Revision = (-1);
+                this.RecordData.Revision = (-1);
                 this.ResultInfo.Message = (StringTable.ReadText370());
                 this.ResultInfo.ErrorMessage = ex.Message;
                 Diagnostics2.DiagnosticLogger.GetInstance().WriteError(LogGuid, StringTable.DecodeAt16540Len28(), StringTable.ReadText002(), new string[] { ex.Message });
@@ -318,16 +318,16 @@ namespace ExportTasks
             }
             catch (System.UnauthorizedAccessException ex)
             {
-                this.ResultInfo.Status = (-1);
-                this.RecordData.Status = (-1);
+                this.ResultInfo.Revision = (-1);
+                this.RecordData.Revision = (-1);
                 this.ResultInfo.Message = (StringTable.ReadText370());
                 this.ResultInfo.ErrorMessage = StringTable.DecodeAt14594Len254();
                 Diagnostics2.DiagnosticLogger.GetInstance().WriteError(LogGuid, StringTable.DecodeAt16540Len28(), StringTable.ReadText313(), new string[] { ex.Message });
             }
             catch (System.Exception ex)
             {
-                this.ResultInfo.Status = (-1);
-                this.RecordData.Status = (-1);
+                this.ResultInfo.Revision = (-1);
+                this.RecordData.Revision = (-1);
                 this.ResultInfo.Message = (StringTable.ReadText370());
                 this.ResultInfo.ErrorMessage = ex.Message;
                 Diagnostics2.DiagnosticLogger.GetInstance().WriteError(LogGuid, StringTable.DecodeAt16540Len28(), StringTable.ReadText315(), new string[] { ex.Message });
@@ -352,9 +352,9 @@ namespace ExportTasks
 
                 // log message
                 ResultInfo.Message = (StringTable.ReadTextAt8666Length36());
-                System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.ExportedCount);
-                System.Threading.Interlocked.Increment(ref this.Connection.Statistics.ProcessedCount);
-                System.Threading.Interlocked.Increment(ref this.Connection.Statistics.CompletedCount);
+                System.Threading.Interlocked.Increment(ref this.Settings.ItemDataRecord.FolderCount);
+                System.Threading.Interlocked.Increment(ref this.Connection.Statistics.ProcessedTally);
+                System.Threading.Interlocked.Increment(ref this.Connection.Statistics.CompletedTally);
                 // Begin, Record and Commit are called in this order for each folder that is
                 // created.
                 Metrics.UsageCounter.Begin(); 

@@ -154,7 +154,7 @@ namespace ExportTasks
             }
             finally
             {
-                if (!exporter.CanContinue)
+                if (!exporter.CanProceed)
                 {
                     exporter.Result = SharePointListExporter.ExportResult.CouldntContinue;
                 }

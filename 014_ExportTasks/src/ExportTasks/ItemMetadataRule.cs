@@ -10,9 +10,9 @@ using static Diagnostics2.DiagnosticLogger;
 
 namespace ExportTasks
 {
-    internal class ItemMetadataRule : ItemMetadataRuleBase
+    internal class ItemMetadataRule : MetadataRuleActionWithStoreAdoption
     {
-        internal ItemMetadataRule(ExportItem exportItem, ExportResultInfo exportResult, SharePointListExporter exporter, string ruleText) : base(exportItem, exportResult, exporter, ruleText)
+        internal ItemMetadataRule(ExportFile exportItem, ExportResultInfo exportResult, SharePointListExporter exporter, string ruleText) : base(exportItem, exportResult, exporter, ruleText)
         {
         }
 

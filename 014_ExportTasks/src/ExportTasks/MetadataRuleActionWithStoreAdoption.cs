@@ -11,12 +11,12 @@ namespace ExportTasks
     using ExportApi;
     using Pelvera.SPListX.Exporting.Model;
 
-    internal abstract class MetadataRuleActionWithStoreAdoption : MetadataRuleBase
+    internal abstract partial class MetadataRuleActionWithStoreAdoption : MetadataRuleBase
     {
-        private Guid RuleActionUniqueKey;
-        private readonly IStore TaskStore;
-        private readonly SharePointListExporter Exporter;
-        private readonly ExportResultInfo ExportResult;
+        protected Guid RuleActionUniqueKey;
+        protected readonly IStore TaskStore;
+        protected readonly SharePointListExporter Exporter;
+        protected readonly ExportResultInfo ExportResult;
 
         internal MetadataRuleActionWithStoreAdoption(IStore sourceStore, ExportResultInfo exportResult,
             SharePointListExporter exporter, string ruleActionType) : base(ruleActionType)

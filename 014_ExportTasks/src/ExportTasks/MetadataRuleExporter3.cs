@@ -17,11 +17,11 @@ namespace ExportTasks
     /// Decides whether one folder is exported under the folder metadata rules, working on the
     /// folder's list item plus its export item.
     /// </summary>
-    internal class MetadataRuleExporter3 : MetadataRuleExporter
+    internal class MetadataRuleExporter3 : MetadataRuleActionWithStoreAdoption
     {
-        private ExportItem exportItem;
+        private ExportFile exportItem;
 
-        public MetadataRuleExporter3(ExportItem exportItem, SourceObject sourceItem, ExportResultInfo resultInfo, SharePointListExporter listExporter, string ruleFilter)
+        public MetadataRuleExporter3(ExportFile exportItem, ExportFile sourceItem, ExportResultInfo resultInfo, SharePointListExporter listExporter, string ruleFilter)
             : base(sourceItem, resultInfo, listExporter, ruleFilter)
         {
             this.exportItem = exportItem;

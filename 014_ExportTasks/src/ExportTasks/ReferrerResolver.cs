@@ -17,7 +17,7 @@ namespace ExportTasks
         /// and write it at once.
         /// </summary>
         private readonly ConcurrentDictionary<string, string> destinationFolderPath;
-        private ExportContext spListItemExportingAction;
+        private ExportFile spListItemExportingAction;
         private ExportOptions spListItemVersionExportAction;
         private WebExportContext spWebExportAction;
 
@@ -26,7 +26,7 @@ namespace ExportTasks
         /// </summary>
         /// <param name="destinationFolderPath">Destination datastructure</param>
         /// <param name="spListItemExportingAction">List Item export action</param>
-        internal ReferrerResolver(ConcurrentDictionary<string, string> destinationFolderPath, ExportContext spListItemExportingAction)
+        internal ReferrerResolver(ConcurrentDictionary<string, string> destinationFolderPath, ExportFile spListItemExportingAction)
         {
             this.destinationFolderPath = destinationFolderPath;
             this.spListItemExportingAction = spListItemExportingAction;

@@ -11,7 +11,7 @@ using Diagnostics2;
 
 namespace ExportTasks
 {
-    internal sealed class SqliteWriter
+    internal sealed partial class SqliteWriter
     {
         private SQLiteConnection connection;
         private string connectionString;

@@ -46,7 +46,7 @@ namespace ExportTasks
       }
       // Checked in order, so a run that can't continue is reported as such even if it was also
       // cancelled or hit the evaluation limit; Complete is set only when none of the three apply.
-      if (!this.exporter.CanContinue)
+      if (!this.exporter.CanProceed)
         this.exporter.Result = SharePointListExporter.ExportResult.CouldntContinue;
       else if (this.exporter.IsCancelled)
         this.exporter.Result = SharePointListExporter.ExportResult.InCompleteByCancellation;

@@ -15,7 +15,7 @@ namespace PermissionExport
 {
 	internal partial class PermissionSource : PermissionExport.SourceBase
 	{
-		internal PermissionSource(ExportApi.ListExportContext context, string siteUrl)
+		internal PermissionSource(ExportApi.ExportFile context, string siteUrl)
 			: base(siteUrl)
 		{
 			client = context.GetClient();
@@ -58,7 +58,7 @@ namespace PermissionExport
 
 		private abstract partial class SourceBase
 		{
-			internal SourceBase(ExportApi.ListExportContext context, string siteUrl)
+			internal SourceBase(ExportApi.ExportFile context, string siteUrl)
 			{
 				siteTitle = string.Empty;
 				siteContext = context;
@@ -92,7 +92,7 @@ namespace PermissionExport
 
 		private class LegacySource : SourceBase
 		{
-			internal LegacySource(ExportApi.ListExportContext context, string siteUrl)
+			internal LegacySource(ExportApi.ExportFile context, string siteUrl)
 				: base(context, siteUrl)
 			{
 			}
@@ -211,7 +211,7 @@ namespace PermissionExport
 
 		private class ModernSource : SourceBase
 		{
-			internal ModernSource(ExportApi.ListExportContext context, string siteUrl)
+			internal ModernSource(ExportApi.ExportFile context, string siteUrl)
 				: base(context, siteUrl)
 			{
 			}

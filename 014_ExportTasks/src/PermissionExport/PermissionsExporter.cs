@@ -522,6 +522,15 @@ namespace PermissionExport
                         Microsoft.SharePoint.Client.UserCollection users = clientContext.Web.SiteGroups.GetById(int.Parse(group.ID)).Users;
                         clientContext.Load(users, (Microsoft.SharePoint.Client.UserCollection u) => u.Include((Microsoft.SharePoint.Client.User d) => d.Id, (Microsoft.SharePoint.Client.User d) => d.Title, (Microsoft.SharePoint.Client.User d) => d.LoginName));
                         await clientContext.ExecuteQueryAsync();
+                        foreach (Microsoft.SharePoint.Client.User user in users)
+                        {
+                            string name = user.LoginName;
+                            if (name.Contains(StringTable.ReadText020()))
+                            {
+                                name = name.Substring(name.LastIndexOf(StringTable.ReadText020()) + 1);
+                            }
+                            group.MemberCollection.Add(new Member { Name = name, Id = user.Id, Title = user.Title });
+                        }
                     }
                 }
                 catch (System.Exception ex)

@@ -11,7 +11,7 @@ namespace App.Resources
     /// Resolves a stored single-person value through the supplied user lookups. Failures are logged
     /// and never thrown to the caller.
     /// </summary>
-    public class PageTitleMetadata : MetadataResolver
+    public partial class PageTitleMetadata : MetadataResolver
     {
         protected readonly Dictionary<string, int> TitleIds;
         protected readonly ConcurrentDictionary<int, ExportApi.ItemDetails> ItemsById;
@@ -46,7 +46,7 @@ namespace App.Resources
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.Instance().WriteError(TaskId, ExportOptions.GetMethodInfo(), StringTable.DecodeAt1824Len32(),
+                DiagnosticLogger.Instance().WriteError(TaskId, CallerInfo.GetMethodInfo(), StringTable.DecodeAt1824Len32(),
                     new string[] {StringTable.DecodeAt5336Len22(), ex.Message});
             }
 
@@ -70,7 +70,7 @@ namespace App.Resources
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.Instance().WriteError(TaskId, ExportOptions.GetMethodInfo(), StringTable.DecodeAt1824Len32(),
+                DiagnosticLogger.Instance().WriteError(TaskId, CallerInfo.GetMethodInfo(), StringTable.DecodeAt1824Len32(),
                     new string[] {StringTable.DecodeAt1042Len22(), ex.Message});
             }
 
@@ -91,7 +91,7 @@ namespace App.Resources
             }
             catch (Exception ex)
             {
-                DiagnosticLogger.Instance().WriteError(TaskId, ExportOptions.GetMethodInfo(), StringTable.DecodeAt1824Len32(),
+                DiagnosticLogger.Instance().WriteError(TaskId, CallerInfo.GetMethodInfo(), StringTable.DecodeAt1824Len32(),
                     new string[] {StringTable.DecodeAt356Len46(), ex.Message});
             }
 

@@ -429,7 +429,7 @@ namespace App.Sharepoint.Export
     /// <summary>
     /// ListViewDisplayInformation
     /// </summary>
-    internal class FolderStatistics
+    internal partial class FolderStatistics
     {
         /// <summary>
         /// Revision
