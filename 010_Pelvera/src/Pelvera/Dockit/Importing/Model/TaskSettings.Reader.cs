@@ -102,6 +102,9 @@ namespace Pelvera.Dockit.Importing.Model
         private static DataTable ReadPage(string path, int startIndex, int count)
         {
             string errorMessage = string.Empty;
+            // The shared reader stops a page of more than one row at the rows it counted last: count this file first.
+            if (count > 1)
+                TextReader.GetFileLinesCount(path, ref errorMessage);
             return TextReader.GetCSVMetadataTable(path, new ProductSettings().JetTextDelimiter, startIndex, count, ref errorMessage);
         }
 
