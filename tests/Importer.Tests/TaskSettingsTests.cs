@@ -122,5 +122,37 @@ namespace Importer.Tests
             Assert.Equal(@"C:\Share\Plans", items[1][Res.COL_SOURCE_PATH]);
             Assert.Equal("http://127.0.0.1/sites/docs/Shared Documents/Plans", items[1][Res.COL_DESTINATION_PATH]);
         }
+
+        /// <summary>
+        /// A re-import takes its entries from the task's re-import item list and, entry by entry, the items and
+        /// results of the earlier run's activity log (read in ascending entry order).
+        /// </summary>
+        [Fact]
+        public void ReimportReadsItsEntriesAndEachEntrysEarlierResults()
+        {
+            var settings = NewTask("Reimport1");
+            Assert.True(settings.Save(true));
+            File.WriteAllText(settings.TaskSettingsReimportCSVFile, "Include,Index,Source,Destination,Version,Action,Remarks,Status,Mode,Folders,Files,Size\r\n" +
+                "True,1,C:\\Share\\A,http://127.0.0.1/sites/docs/Shared Documents,,,,,,2,5,1024\r\n" +
+                "False,3,C:\\Share\\B,http://127.0.0.1/sites/docs/Shared Documents,,,,,,0,1,10\r\n");
+            string activityLog = Path.Combine(_folder, "activitylog.txt");
+            File.WriteAllText(activityLog, "SourceIndex,Source,ActionResult\r\n" +
+                "1,C:\\Share\\A\\a.txt,1\r\n1,C:\\Share\\A\\b.txt,0\r\n3,C:\\Share\\B\\c.txt,1\r\n");
+
+            Assert.Equal(2, settings.GetReimportRowCount());
+            Assert.Equal(new[] { "True", "2", "5", "1024" }, settings.ReimportCollection[1]);
+            Assert.Equal(new[] { "False", "0", "1", "10" }, settings.ReimportCollection[3]);
+
+            settings.InitializeReimportActivityReader(activityLog, TaskTypes.SharepointOnlineImport);
+            var first = settings.GetReimportActivityDetails(1);
+            Assert.Equal(2, first.Count);
+            Assert.Equal(1, first[@"C:\Share\A\a.txt"]);
+            Assert.Equal(0, first[@"C:\Share\A\b.txt"]);
+            // The row of entry 3 ended the first read; it is handed back first on the next.
+            var second = settings.GetReimportActivityDetails(3);
+            Assert.Single(second);
+            Assert.Equal(1, second[@"C:\Share\B\c.txt"]);
+            settings.CloseReimportActivityReader();
+        }
     }
 }

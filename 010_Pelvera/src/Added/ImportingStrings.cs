@@ -1,5 +1,5 @@
 // String tables of the importer that the runner TaskRunner names by their namespaces (CommonLibrary.Text,
-// ApplicationStringConstants, Resources, Properties.Resources, Pelvera.DMS.Resources) and no file of the first commit
+// ApplicationStringConstants, ExceptionMessages, Resources, Properties.Resources, Pelvera.DMS.Resources) and no file of the first commit
 // holds. Their texts are not in the first commit: each member is a placeholder that holds its own name (BUILD.md).
 namespace Pelvera.Dockit.CommonLibrary
 {
@@ -25,6 +25,12 @@ namespace Pelvera.Dockit.CommonLibrary
 }
 namespace Pelvera.Dockit.Importing
 {
+    /// <summary>The runner's exception texts (TaskRunner.17 names the table ex).</summary>
+    public static class ExceptionMessages
+    {
+        public const string FolderCreationFailedErrorMessage = nameof(FolderCreationFailedErrorMessage);
+        public const string TaskProceedExistsErrorMessage = nameof(TaskProceedExistsErrorMessage);
+    }
     public static partial class ApplicationStringConstants
     {
         public const string AfterItemProcess = nameof(AfterItemProcess);

@@ -79,7 +79,10 @@ namespace Pelvera.DocKIT.Controls
         Default,
         Specified,
         FromMetadata,
-        UseFunction
+        UseFunction,
+        // A comment from the file's custom or summary document properties (the importer's runner, 010 TaskRunner.3).
+        FromCustomProperty,
+        FromSummaryProperty
     }
     
     public enum ContentApprovalStatusOptions
@@ -120,7 +123,9 @@ namespace Pelvera.DocKIT.Controls
         UseSpecifiedValue = 6,
         FileSystem = 1,
         CustomProperty = 3,
-        UseValueInLastVersion = 7
+        UseValueInLastVersion = 7,
+        // A date given by a formula (the importer's runner, 010 TaskRunner.4 and ReviewApprovalSettings).
+        UseFunction = 8
     }
     /// <summary>
     /// Numbers are set by hand and do not follow declaration order; new members need unused

@@ -4,6 +4,7 @@ using System.Linq;
 using System.Xml.Linq;
 using Pelvera.XPlica.Exporting.Metadata;
 using static Pelvera.Windows.Application.Logging.ErrorLog;
+using Pelvera.Windows.Application.Logging;
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
     /// <summary>

@@ -22,7 +22,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     /// <summary>
     /// The class provides documents import functionalities.
     /// </summary>
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DocKIT.ITaskRunner, ICheckSumUpdater
     {
         #region Class Methods.
 

@@ -23,6 +23,7 @@ using Pelvera.DMS.Migration.SharePoint.CSOM;
 using Pelvera.Dockit.Importing.Model;
 using static Pelvera.Dockit.Importing.Model.FileOptions;
 using Pelvera.Dockit.Importing.Model.IO;
+using File = Pelvera.Dockit.Importing.Model.IO.File;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.Windows.Application;
 using Pelvera.Windows.Application.Conversion;

@@ -456,7 +456,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 					// ReimportCollection. Index is a separate count that can be realigned to it.
 					int contentFileLoopIndex = 1;
 					var Lines = _taskSettings.GetFileLines(_taskSettings.ContentFileName);
-					var records = _taskSettings.ContentTable;
+					var records = ((IReadPage)_taskSettings).ContentTable;
 					#region Calculation started for each Line
 					foreach (string line in Lines)
 					{

@@ -304,7 +304,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         // The table is copied so that later changes to _metadataTable do not reach
                         // the task settings' own table.
-                        _metadataTable = _taskSettings.ContentTable.Copy();
+                        _metadataTable = ((IReadPage)_taskSettings).ContentTable.Copy();
                     }
 
                     if (_metadataTable != null)

@@ -15,6 +15,7 @@ using Pelvera.Dockit.Importing.SOM;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.Dockit.CommonLibrary;
 using Microsoft.SharePoint.Client;
+using File = System.IO.File;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.Dockit.Importing.ProcessManagement.NTFSPermissionsMapping;

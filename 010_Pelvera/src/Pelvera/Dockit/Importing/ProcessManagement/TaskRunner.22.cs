@@ -671,7 +671,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         }
                         // System data is written for these task types, for version-12 servers, or
                         // when a folder approval status is set in the mapping.
-                        if ((_taskType == TaskTypes.TASKTYPE_CONTENTMIGRATOR) || (_taskType == TaskTypes.TASKTYPE_NTFSIMPORTER) || _list.GetWeb().GetServer().GetVersionFamily() == SPVersionFamily.VERSION_FAMILY_12 || (_mappingSettings != null && _mappingSettings.MetadataSettings.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.CONTENT_APPROVALSTATUS_NONE))
+                        if ((_taskType == TaskTypes.TASKTYPE_CONTENTMIGRATOR) || (_taskType == TaskTypes.TASKTYPE_NTFSIMPORTER) || _list.GetWeb().GetServer().GetVersionFamily() == SPVersionFamily.VERSION_FAMILY_12 || (_mappingSettings != null && _mappingSettings.MetadataSettings.FolderContentApprovalStatus != ContentApprovalStatusOptions.None))
                         {
                             PersistSystemData(xpList, xpFolderToProcess, itemDetails.DefaultFields);
                         }    

@@ -850,20 +850,20 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         {
                             if (string.Equals(dirSource, fileSource, StringComparison.InvariantCultureIgnoreCase))
                             {
-                                itemRows = new DataRow[] { this._taskSettings.ContentTable.Rows[0] };
+                                itemRows = new DataRow[] { ((IReadPage)this._taskSettings).ContentTable.Rows[0] };
                             }
                             else
                             {
-                                string source = this._taskSettings.ContentTable.Rows[0][ApplicationConstants.CustomSourceColumns.CustomSource].ToString();
+                                string source = ((IReadPage)this._taskSettings).ContentTable.Rows[0][ApplicationConstants.CustomSourceColumns.CustomSource].ToString();
                                 if (string.Equals(source, dirSource + ApplicationConstants.MetaDataFileSuffix, StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    itemRows = new DataRow[] { this._taskSettings.ContentTable.Rows[0] };
+                                    itemRows = new DataRow[] { ((IReadPage)this._taskSettings).ContentTable.Rows[0] };
                                 }
                                 else if (isValidationRequired == true)
                                 {
                                     if (string.Equals(source, dirSource + ApplicationConstants.OldMetaDataFileSuffix, StringComparison.InvariantCultureIgnoreCase))
                                     {
-                                        itemRows = new DataRow[] { this._taskSettings.ContentTable.Rows[0] };
+                                        itemRows = new DataRow[] { ((IReadPage)this._taskSettings).ContentTable.Rows[0] };
                                     }
                                     // itemRows is null at this point unless the old-suffix match
                                     // set it, so this fallback does not run after a miss.
@@ -871,18 +871,18 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         String.Equals(fileSource, dirSource, StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         string dirMetaDataValuesSource = string.Concat(dirSource, ApplicationConstants.DirectoryMetaDataFileSuffix);
-                                        itemRows = new DataRow[] { this._taskSettings.ContentTable.Rows[0] };
+                                        itemRows = new DataRow[] { ((IReadPage)this._taskSettings).ContentTable.Rows[0] };
                                     }
                                 }
                                 else
                                 {
                                     if (string.Equals(source, dirSource + ApplicationConstants.DirectoryMetaDataFileSuffix, StringComparison.InvariantCultureIgnoreCase))
                                     {
-                                        itemRows = new DataRow[] { this._taskSettings.ContentTable.Rows[0] };
+                                        itemRows = new DataRow[] { ((IReadPage)this._taskSettings).ContentTable.Rows[0] };
                                     }
                                     else if (string.Equals(source, dirSource + ApplicationConstants.CopyMetaDataFileSuffix, StringComparison.InvariantCultureIgnoreCase))
                                     {
-                                        itemRows = new DataRow[] { this._taskSettings.ContentTable.Rows[0] };
+                                        itemRows = new DataRow[] { ((IReadPage)this._taskSettings).ContentTable.Rows[0] };
                                     }
                                 }
                             }
@@ -950,7 +950,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         // Self-contained packages always take the first content row, so an empty
                         // ContentTable throws. The exception is logged, and an empty dictionary is
                         // returned.
-                        itemRows = new DataRow[] { this._taskSettings.ContentTable.Rows[0] };
+                        itemRows = new DataRow[] { ((IReadPage)this._taskSettings).ContentTable.Rows[0] };
                         if (itemRows != null && itemRows.Length != 0)
                         {
                             itemRow = itemRows[0];

@@ -50,15 +50,15 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             try
             {
                 fileLine = line;
-                row = _taskSettings.ContentTable.NewRow();
+                row = ((IReadPage)_taskSettings).ContentTable.NewRow();
                 rowItems = _taskSettings.GetEntityValues(fileLine);
 
                 // Surplus values are dropped so that a line with more fields than the table has
                 // columns still loads. A shorter line leaves the missing columns at their
                 // defaults.
-                if (rowItems.Count() > _taskSettings.ContentTable.Columns.Count)
+                if (rowItems.Count() > ((IReadPage)_taskSettings).ContentTable.Columns.Count)
                 {
-                    rowItems = rowItems.Take<string>(_taskSettings.ContentTable.Columns.Count).ToArray();
+                    rowItems = rowItems.Take<string>(((IReadPage)_taskSettings).ContentTable.Columns.Count).ToArray();
                 }
 
                 // A new row is built from the table but never added to it. Setting ItemArray fails
@@ -93,9 +93,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     // table is therefore always the current item.
                     _taskSettings.ReadAsPage(index, 1);
 
-                    if (_taskSettings.ContentTable != null)
+                    if (((IReadPage)_taskSettings).ContentTable != null)
                     {
-                        row = _taskSettings.ContentTable.Rows.Count > 0 ? _taskSettings.ContentTable.Rows[0] : null;
+                        row = ((IReadPage)_taskSettings).ContentTable.Rows.Count > 0 ? ((IReadPage)_taskSettings).ContentTable.Rows[0] : null;
                     }
                 }
                 else
@@ -124,9 +124,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     // and does not start the source again.
                     _previousIndex = newIndex;
 
-                    if (_taskSettings.ContentTable != null)
+                    if (((IReadPage)_taskSettings).ContentTable != null)
                     {
-                        row = _taskSettings.ContentTable.Rows.Count > 0 ? _taskSettings.ContentTable.Rows[0] : null;
+                        row = ((IReadPage)_taskSettings).ContentTable.Rows.Count > 0 ? ((IReadPage)_taskSettings).ContentTable.Rows[0] : null;
                     }
                 }
             }
@@ -222,28 +222,28 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         if (_isBatchUsedAsMetadata)
                         {
                             if (string.Equals(relativeButFullSourcePath, absoluteSourcePath, StringComparison.InvariantCultureIgnoreCase))
-                                foundRows = new DataRow[] { _taskSettings.ContentTable.Rows[0] };
+                                foundRows = new DataRow[] { ((IReadPage)_taskSettings).ContentTable.Rows[0] };
                             else
                             {
-                                string temp = _taskSettings.ContentTable.Rows[0][FileEntityAttributes.RelativedPath].ToString();
+                                string temp = ((IReadPage)_taskSettings).ContentTable.Rows[0][FileEntityAttributes.RelativedPath].ToString();
                                 if (string.Equals(temp, relativeButFullSourcePath + ".", StringComparison.InvariantCultureIgnoreCase))
-                                    foundRows = new DataRow[] { _taskSettings.ContentTable.Rows[0] };
+                                    foundRows = new DataRow[] { ((IReadPage)_taskSettings).ContentTable.Rows[0] };
 
                                 else if (isFolder)
                                 {
                                     if (string.Equals(temp, relativeButFullSourcePath + "\\.", StringComparison.InvariantCultureIgnoreCase))
-                                        foundRows = new DataRow[] { _taskSettings.ContentTable.Rows[0] };
+                                        foundRows = new DataRow[] { ((IReadPage)_taskSettings).ContentTable.Rows[0] };
 
                                     // foundRows is still null here whenever the "\." match above
                                     // failed, so this test never passes.
                                     if (foundRows != null && foundRows.Length == 0 && string.Equals(sourceFilePath, relativeButFullSourcePath, StringComparison.InvariantCultureIgnoreCase))
                                     {
-                                        foundRows = new DataRow[] { _taskSettings.ContentTable.Rows[0] };
+                                        foundRows = new DataRow[] { ((IReadPage)_taskSettings).ContentTable.Rows[0] };
                                     }
                                 }
 
                                 else if (string.Equals(temp, relativeButFullSourcePath + "\\..", StringComparison.InvariantCultureIgnoreCase))
-                                    foundRows = new DataRow[] { _taskSettings.ContentTable.Rows[0] };
+                                    foundRows = new DataRow[] { ((IReadPage)_taskSettings).ContentTable.Rows[0] };
                             }
                         }
                         else if (_metadataTable != null)
@@ -285,7 +285,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     case TaskType.ExportCustom:
                         // These export types always use the current batch row. An empty
                         // ContentTable throws here, and the catch then returns null.
-                        foundRows = new DataRow[] { _taskSettings.ContentTable.Rows[0] };
+                        foundRows = new DataRow[] { ((IReadPage)_taskSettings).ContentTable.Rows[0] };
                         break;
                 }
                 // For every path form, only the first matching metadata row is used.

@@ -56,14 +56,14 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             string noMatchAlternatePropertyValue = string.Empty;
                             switch (_mappingSettings.MetadataSettings.FileCreatedByOptions)
                             {
-                                case MetadataSystemUserUpdateOptions.suUsingEmpty:
+                                case SystemUserUpdateOptions.None:
                                     columnValue = string.Empty;
                                     break;
-                                case MetadataSystemUserUpdateOptions.suUsingConstant:
+                                case SystemUserUpdateOptions.UseSpecifiedValue:
                                     columnValue = _mappingSettings.MetadataSettings.FileCreatedBy;
                                     userID = olist.Provider.GetSystemUserIDFromName(columnValue, UserIDQueryType.All, ref assignedUserName);
                                     break;
-                                case MetadataSystemUserUpdateOptions.suUsingEvaluate:
+                                case SystemUserUpdateOptions.UseFunction:
                                     // Evaluate may write a problem into propertyValue. The user
                                     // lookup still runs on whatever text it returned, so a failed
                                     // evaluation usually leads to a GeneralError or
@@ -71,7 +71,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     columnValue = Evaluate(_mappingSettings.MetadataSettings.FileCreatedBy, metadataDetails, absoluteSourcePath1, out propertyValue);
                                     userID = olist.Provider.GetSystemUserIDFromName(columnValue, UserIDQueryType.All, ref assignedUserName);
                                     break;
-                                case MetadataSystemUserUpdateOptions.suUsingFields:
+                                case SystemUserUpdateOptions.MetadataFileColumn:
                                     // With no metadata at all, columnValue stays empty and userID
                                     // stays GeneralError, which the fallback chain below then
                                     // handles.
@@ -91,8 +91,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     }
                                     break;
 
-                                case MetadataSystemUserUpdateOptions.suUsingFileProperties:
-                                case MetadataSystemUserUpdateOptions.suUsingFolderProperties:
+                                case SystemUserUpdateOptions.CustomProperty:
+                                case SystemUserUpdateOptions.SummaryProperty:
                                     // File and folder properties can only be read from a local
                                     // source path. For the XPlica import task type the read is
                                     // skipped, and the "not applicable" message is logged instead.
@@ -233,21 +233,21 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             string noMatchAlternatePropertyValue = string.Empty;
                             switch (_mappingSettings.MetadataSettings.FileModifiedByOptions)
                             {
-                                case MetadataSystemUserUpdateOptions.suUsingEmpty:
+                                case SystemUserUpdateOptions.None:
                                     columnValue = string.Empty;
                                     break;
-                                case MetadataSystemUserUpdateOptions.suUsingConstant:
+                                case SystemUserUpdateOptions.UseSpecifiedValue:
                                     columnValue = _mappingSettings.MetadataSettings.FileModifiedBy;
                                     userID = olist.Provider.GetSystemUserIDFromName(columnValue, UserIDQueryType.All, ref assignedUserName);
                                     break;
-                                case MetadataSystemUserUpdateOptions.suUsingEvaluate:
+                                case SystemUserUpdateOptions.UseFunction:
                                     // The original absoluteSourcePath parameter is used here,
                                     // while the property branch uses absPath. Both always hold the
                                     // same string.
                                     columnValue = Evaluate(_mappingSettings.MetadataSettings.FileModifiedBy, metadataDetails, absoluteSourcePath, out propertyValue);
                                     userID = olist.Provider.GetSystemUserIDFromName(columnValue, UserIDQueryType.All, ref assignedUserName);
                                     break;
-                                case MetadataSystemUserUpdateOptions.suUsingFields:
+                                case SystemUserUpdateOptions.MetadataFileColumn:
                                     if (metadataDetails != null && metadataDetails.Count > 0)
                                     {
                                         if (metadataDetails.ContainsKey(_mappingSettings.MetadataSettings.FileModifiedBy.ToLower()))
@@ -260,8 +260,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     }
                                     break;
 
-                                case MetadataSystemUserUpdateOptions.suUsingFileProperties:
-                                case MetadataSystemUserUpdateOptions.suUsingFolderProperties:
+                                case SystemUserUpdateOptions.CustomProperty:
+                                case SystemUserUpdateOptions.SummaryProperty:
                                     if (_taskType != ValueConstants.XPLICA_IMPORT)
                                     {
                                         string retrieveProperties = _mappingSettings.MetadataSettings.FileModifiedBy;
@@ -369,26 +369,26 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 {
                     switch (_mappingSettings.MetadataSettings.CheckInCommentOption)
                     {
-                        case MetadataCheckInCommentOptions.cioUsingEmpty:
+                        case CheckInCommentOptions.Default:
                             propertyValue = string.Empty;
                             break;
-                        case MetadataCheckInCommentOptions.cioUsingConstant:
+                        case CheckInCommentOptions.Specified:
                             // The second argument differs from the approver-comment call below,
                             // which passes false.
                             propertyValue = GetImportComments(_mappingSettings.MetadataSettings.CheckInComments, true);
                             break;
-                        case MetadataCheckInCommentOptions.cioUsingFields:
+                        case CheckInCommentOptions.FromMetadata:
                             if (metadataDetails != null && metadataDetails.Count > 0)
                             {
                                 if (metadataDetails.ContainsKey(_mappingSettings.MetadataSettings.CheckInComments.ToLower()))
                                 { propertyValue = metadataDetails[_mappingSettings.MetadataSettings.CheckInComments.ToLower()].ToString(); }
                             }
                             break;
-                        case MetadataCheckInCommentOptions.cioUsingEvaluate:
+                        case CheckInCommentOptions.UseFunction:
                             propertyValue = Evaluate(_mappingSettings.MetadataSettings.CheckInComments, metadataDetails, absoluteSourcePath1, out scondColumnValue);
                             break;
-                        case MetadataCheckInCommentOptions.cioUsingFileProperties:
-                        case MetadataCheckInCommentOptions.cioUsingFolderProperties:
+                        case CheckInCommentOptions.FromCustomProperty:
+                        case CheckInCommentOptions.FromSummaryProperty:
                             if (_taskType != ValueConstants.XPLICA_IMPORT)
                             { propertyValue = FetchFileProperties(_mappingSettings.MetadataSettings.CheckInComments, absoluteSourcePath1, out scondColumnValue); }
                             else

@@ -66,13 +66,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             #region Folder Created On have a  URL Value Mapping 
                             switch (_mappingSettings.MetadataSettings.FolderCreatedDateOptions)
                             {
-                                case MetadataSystemDateUpdateOptions.CurrentSharePointSystemDate:
+                                case SystemDateUpdateOptions.None:
                                     // With this option the folder is given MinValue and no UTC
                                     // value, and no source is consulted.
                                     systemDate = DateTime.MinValue;
                                     break;
-                                case MetadataSystemDateUpdateOptions.PropertyValues:
-                                case MetadataSystemDateUpdateOptions.SCOMMetadataExpression:
+                                case SystemDateUpdateOptions.FileSystem:
+                                case SystemDateUpdateOptions.CustomProperty:
 
                                     #region Get Folder Created On from Path's Source Property
                                     sysDate = DateTime.MinValue;
@@ -105,7 +105,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     #endregion Get Folder Created On from Path's Source Property
 
                                     break;
-                                case MetadataSystemDateUpdateOptions.MetadataProperty:
+                                case SystemDateUpdateOptions.MetadataFileColumn:
 
                                     #region Get Folder Created On from metadata container
                                     // If the metadata dictionary is null or empty, the date stays
@@ -164,7 +164,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     }
                                     break;
                                 #endregion Get Folder Created On from metadata container
-                                case MetadataSystemDateUpdateOptions.Static:
+                                case SystemDateUpdateOptions.UseSpecifiedValue:
 
                                     #region If Folder Created Date mapped to Static Value
                                     systemDate = DateTime.MinValue;
@@ -280,16 +280,16 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             DateTime sysDate;
                             string modifiedDate = String.Empty;
 
-                            MetadataSystemDateUpdateOptions sysdateUpdateOption = _mappingSettings.MetadataSettings.FolderModifiedDateOptions;
+                            SystemDateUpdateOptions sysdateUpdateOption = _mappingSettings.MetadataSettings.FolderModifiedDateOptions;
 
                             #region Folder Modified on have a  URL Value Mapping
                             switch (sysdateUpdateOption)
                             {
-                                case MetadataSystemDateUpdateOptions.CurrentSharePointSystemDate:
+                                case SystemDateUpdateOptions.None:
                                     systemDate = DateTime.MinValue;
                                     break;
-                                case MetadataSystemDateUpdateOptions.PropertyValues:
-                                case MetadataSystemDateUpdateOptions.SCOMMetadataExpression:
+                                case SystemDateUpdateOptions.FileSystem:
+                                case SystemDateUpdateOptions.CustomProperty:
                                     #region Get Folder Modified on from Path's Source Property
                                     sysDate = DateTime.MinValue;
                                     if (_taskType != Constants.ORPHANAGEREPORT)
@@ -321,7 +321,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     }
                                     break;
                                 #endregion Get Folder Modified on from Path's Source Property
-                                case MetadataSystemDateUpdateOptions.MetadataProperty:
+                                case SystemDateUpdateOptions.MetadataFileColumn:
                                     #region Get Folder Modified on from metadata container
                                     // An empty or null metadata dictionary leaves MinValue in
                                     // place without any warning.
@@ -369,7 +369,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     }
                                     break;
                                 #endregion Get Folder Modified on from metadata container
-                                case MetadataSystemDateUpdateOptions.Static:
+                                case SystemDateUpdateOptions.UseSpecifiedValue:
                                     #region If Folder Modified Date mapped to Static Value
                                     // The static branch does not reset the date to MinValue first,
                                     // so a successful parse simply replaces the initial current
@@ -385,7 +385,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     }
                                     break;
                                 #endregion If Folder Modified Date mapped to Static Value 
-                                case MetadataSystemDateUpdateOptions.SCOMURLExpression:
+                                case SystemDateUpdateOptions.UseFunction:
                                     #region Evaluate URL Expression
                                     string computedValue = string.Empty;
                                     // Evaluate resolves the mapping expression against the
@@ -510,24 +510,24 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             #region Folder Created by have a  URL Value Mapping
                             switch (_mappingSettings.MetadataSettings.FolderCreatedByOptions)
                             {
-                                case MetadataSystemUserUpdateOptions.CurrentUser:
+                                case SystemUserUpdateOptions.None:
                                     // No lookup is made for CurrentUser, so the ID stays "not
                                     // found". The not-found warning and the alternate chain then
                                     // decide the final user.
                                     createdBy = string.Empty;
                                     break;
-                                case MetadataSystemUserUpdateOptions.Static:
+                                case SystemUserUpdateOptions.UseSpecifiedValue:
                                     createdBy = _mappingSettings.MetadataSettings.FolderCreatedBy;
                                     systemUserID = list.GetSiteDetails().GetSystemUserID(createdBy, UserIDQueryType.ByUserLogin, ref systemUserIdentity);
                                     break;
-                                case MetadataSystemUserUpdateOptions.SCOMMetadataExpression:
+                                case SystemUserUpdateOptions.UseFunction:
                                     createdBy = Evaluate(_mappingSettings.MetadataSettings.FolderCreatedBy, metaDataInfo, path, out sWarningOrError);
                                     // The expression result is looked up even when Evaluate
                                     // reported a problem. The reported message still takes
                                     // precedence in the checks below.
                                     systemUserID = list.GetSiteDetails().GetSystemUserID(createdBy, UserIDQueryType.ByUserLogin, ref systemUserIdentity);
                                     break;
-                                case MetadataSystemUserUpdateOptions.MetadataProperty:
+                                case SystemUserUpdateOptions.MetadataFileColumn:
                                     #region Get Folder Created by from metadata container
                                     // When the metadata dictionary is null or empty, no message is
                                     // set, and the not-found check below produces one with an
@@ -544,8 +544,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     }
                                     break;
                                 #endregion Get Folder Created by from metadata container
-                                case MetadataSystemUserUpdateOptions.PropertyValues:
-                                case MetadataSystemUserUpdateOptions.CustomEvaluate:
+                                case SystemUserUpdateOptions.CustomProperty:
+                                case SystemUserUpdateOptions.SummaryProperty:
                                     // Orphanage report tasks never read source properties, so the
                                     // user always comes from the alternate steps.
                                     if (_taskType != Constants.ORPHANAGEREPORT)
@@ -688,20 +688,20 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             #region Folder Modified by have a  URL Value Mapping
                             switch (_mappingSettings.MetadataSettings.FolderModifiedByOptions)
                             {
-                                case MetadataSystemUserUpdateOptions.CurrentUser:
+                                case SystemUserUpdateOptions.None:
                                     // CurrentUser makes no lookup, so the ID stays "not found" and
                                     // the alternate chain runs.
                                     modifiedBy = string.Empty;
                                     break;
-                                case MetadataSystemUserUpdateOptions.Static:
+                                case SystemUserUpdateOptions.UseSpecifiedValue:
                                     modifiedBy = _mappingSettings.MetadataSettings.FolderModifiedBy;
                                     systemUserID = list.GetSiteDetails().GetSystemUserID(modifiedBy, UserIDQueryType.ByUserLogin, ref systemUserIdentity);
                                     break;
-                                case MetadataSystemUserUpdateOptions.SCOMMetadataExpression:
+                                case SystemUserUpdateOptions.UseFunction:
                                     modifiedBy = Evaluate(_mappingSettings.MetadataSettings.FolderModifiedBy, metaDataInfo, path, out sWarningOrError);
                                     systemUserID = list.GetSiteDetails().GetSystemUserID(modifiedBy, UserIDQueryType.ByUserLogin, ref systemUserIdentity);
                                     break;
-                                case MetadataSystemUserUpdateOptions.MetadataProperty:
+                                case SystemUserUpdateOptions.MetadataFileColumn:
                                     #region Get Folder Modified by from metadata container
                                     // An empty or null metadata dictionary sets no message. The
                                     // not-found check below then reports an empty login.
@@ -717,8 +717,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     }
                                     break;
                                 #endregion Get Folder Modified by from metadata container
-                                case MetadataSystemUserUpdateOptions.PropertyValues:
-                                case MetadataSystemUserUpdateOptions.CustomEvaluate:
+                                case SystemUserUpdateOptions.CustomProperty:
+                                case SystemUserUpdateOptions.SummaryProperty:
                                     // Orphanage report tasks skip the source properties and rely
                                     // on the fallbacks.
                                     if (_taskType != Constants.ORPHANAGEREPORT)

@@ -288,10 +288,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     // or dates, approval status), or a document or folder content
                                     // type has a source. If nothing is changed, the plain upload
                                     // is enough.
-                                    if (_mappingSettings == null || (_mappingSettings.ColumnMapping.Columns.Count == 0 && _mappingSettings.MetadataSettings.FileCreatedByOptions == MetadataSystemUserUpdateOptions.Default
-                                                    && _mappingSettings.MetadataSettings.FileModifiedByOptions == MetadataSystemUserUpdateOptions.Default
-                                                    && _mappingSettings.MetadataSettings.FileCreatedDateOptions == MetadataSystemDateUpdateOptions.Default
-                                                    && _mappingSettings.MetadataSettings.FileModifiedDateOptions == MetadataSystemDateUpdateOptions.Default
+                                    if (_mappingSettings == null || (_mappingSettings.ColumnMapping.Columns.Count == 0 && _mappingSettings.MetadataSettings.FileCreatedByOptions == SystemUserUpdateOptions.None
+                                                    && _mappingSettings.MetadataSettings.FileModifiedByOptions == SystemUserUpdateOptions.None
+                                                    && _mappingSettings.MetadataSettings.FileCreatedDateOptions == SystemDateUpdateOptions.None
+                                                    && _mappingSettings.MetadataSettings.FileModifiedDateOptions == SystemDateUpdateOptions.None
                                                     && _mappingSettings.MetadataSettings.FileContentApprovalStatus == ContentApprovalStatusOptions.DoNotUpdate)
                                                     && ((_taskSettings.DocumentContentType == null || String.IsNullOrEmpty(_taskSettings.DocumentContentType.Source))
                                                     && (_taskSettings.FolderContentType == null || String.IsNullOrEmpty(_taskSettings.FolderContentType.Source))))

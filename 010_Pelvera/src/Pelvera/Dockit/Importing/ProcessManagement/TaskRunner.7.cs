@@ -24,7 +24,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     /// <summary>
     /// Import file process runner manager
     /// </summary>
-    public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
+    public partial class TaskRunner : TaskRunnerBase, IMoveFile, Pelvera.DocKIT.ITaskRunner, ICheckSumUpdater
     {
         #region Import file/folder as drop off library
 

@@ -28,6 +28,8 @@ using Pelvera.DMS.MetaData;
 using Pelvera.Licensing;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.FileSystem;
+using MappingUsers = Pelvera.DocKIT.Controls.MappingUsers;
+using GroupCollection = Microsoft.SharePoint.Client.GroupCollection;
 using Pelvera.XPlica;
 using Web = Pelvera.SharePoint.Remoting.Web;
 using Pelvera.DMS.Adapter.Csv;

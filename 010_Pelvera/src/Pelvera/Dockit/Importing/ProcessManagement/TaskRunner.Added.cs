@@ -2,7 +2,8 @@
 // the ITaskRunner/ICheckSumUpdater members that the UI (027 TaskProgressForm, MoveItemsDialog) and the settings model
 // (TaskValidator.CheckSumUpdater) call, the validation-activity record that RunTask and the activity log update, and
 // the log and rule-table names of TaskRunner.12 and the run's own log captions (placeholders holding their own names,
-// BUILD.md; only the separators that the code splits and filters by have their plain values).
+// BUILD.md; only the separators that the code splits and filters by have their plain values), and the file and folder
+// properties that the metadata rules and mappings read (TaskRunner.3, 4, 12, 13, 25).
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -494,6 +495,69 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(_EventIdentifier, "FetchFileProperties", filePath, ex.Message);
             }
             return string.Empty;
+        }
+
+        /// <summary>
+        /// The value of the folder's property propertyName as the file system holds it (Name, FullName, CreationTime,
+        /// LastWriteTime, Attributes …; TaskRunner.4, 13: folder names, dates and users from folder properties);
+        /// errorMessage says why there is none.
+        /// </summary>
+        private string FetchFolderProperties(string propertyName, string folderPath, out string errorMessage)
+        {
+            errorMessage = string.Empty;
+            try
+            {
+                System.Reflection.PropertyInfo property = typeof(DirectoryInfo).GetProperty(propertyName.Trim(),
+                    System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.IgnoreCase);
+                if (property != null)
+                    return Convert.ToString(property.GetValue(new DirectoryInfo(folderPath)), System.Globalization.CultureInfo.CurrentCulture);
+                errorMessage = "No folder property " + propertyName;
+            }
+            catch (Exception ex)
+            {
+                errorMessage = ex.Message;
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(_EventIdentifier, "FetchFolderProperties", folderPath, ex.Message);
+            }
+            return string.Empty;
+        }
+
+        /// <summary>
+        /// The shell property propertyName (SystemProperty) of a file or folder, for the file system and media columns of a
+        /// metadata rule row (TaskRunner.12). The shell's property store is not on this system: the file system gives the
+        /// attributes, path and names, the run's user and computer, the document properties (DSOFile) the summary
+        /// ones; any other property (media, image) has no value, and action says so.
+        /// </summary>
+        private void RetriveFilePropertyFor(string path, string propertyName, out string propertyValue, out string action)
+        {
+            propertyValue = string.Empty;
+            action = string.Empty;
+            try
+            {
+                switch (propertyName)
+                {
+                    case SystemProperty._str_Attributes: propertyValue = System.IO.File.GetAttributes(path).ToString(); return;
+                    case SystemProperty._str_ItemPathDisplay:
+                    case SystemProperty._str_ParsingPath: propertyValue = System.IO.Path.GetFullPath(path); return;
+                    case SystemProperty._str_NameWithoutExtension: propertyValue = System.IO.Path.GetFileNameWithoutExtension(path); return;
+                    case SystemProperty._str_UserName: propertyValue = Environment.UserName; return;
+                    case SystemProperty._str_ComputerName: propertyValue = Environment.MachineName; return;
+                }
+                DSOFile.SummaryProperties summary = FilePropertyContainer(path).SummaryProperties;
+                switch (propertyName)
+                {
+                    case SystemProperty._proTitle: propertyValue = summary.Title; return;
+                    case SystemProperty._proSubject: propertyValue = summary.Subject; return;
+                    case SystemProperty._proDescriptionAuthor: propertyValue = summary.Author; return;
+                    case SystemProperty._proKeywords: propertyValue = summary.Keywords; return;
+                    case SystemProperty._proComment: propertyValue = summary.Comments; return;
+                    case SystemProperty._proCompany: propertyValue = summary.Company; return;
+                }
+                action = propertyName;
+            }
+            catch (Exception ex)
+            {
+                action = propertyName + " " + ex.Message;
+            }
         }
 
         /// <summary>

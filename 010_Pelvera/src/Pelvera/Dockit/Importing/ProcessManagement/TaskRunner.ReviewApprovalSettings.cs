@@ -371,11 +371,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             {
                                 // Null explicitly clears the created date to MinValue without
                                 // error.
-                                case MetadataSystemDateUpdateOptions.Null:
+                                case SystemDateUpdateOptions.None:
                                     _dtcreated = System.DateTime.MinValue;
                                     break;
-                                case MetadataSystemDateUpdateOptions.MetadataFile:
-                                case MetadataSystemDateUpdateOptions.MetadataFolder:
+                                case SystemDateUpdateOptions.FileSystem:
+                                case SystemDateUpdateOptions.CustomProperty:
                                     System.DateTime _dtXmlCreatedDate = System.DateTime.MinValue;
                                     if (_taskType != StringEnum.Instance.Migration)
                                     {
@@ -420,7 +420,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(StringEnum.Instance.MigrationTitle, StringEnum.Instance.DateUpdatedLog, new object[] { _dtcreated.ToString(), _dtutc.ToString() });
                                     }
                                     break;
-                                case MetadataSystemDateUpdateOptions.Keyword:
+                                case SystemDateUpdateOptions.MetadataFileColumn:
                                     _dtcreated = System.DateTime.MinValue;
                                     // With null or empty metadata no error is set, so the created
                                     // date is returned as MinValue and no alternate is applied.
@@ -470,7 +470,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     break;
                                 // A fixed date is parsed with the current culture only; the
                                 // configured date and time formats are not applied here.
-                                case MetadataSystemDateUpdateOptions.Date:
+                                case SystemDateUpdateOptions.UseSpecifiedValue:
                                     _dtcreated = System.DateTime.MinValue;
                                     try
                                     {
@@ -482,7 +482,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         _errorMessage = StringEnum.Instance.InvalidDateInKeyword + ex.Message + StringEnum.Instance.XmlInvalidDateLogPatthern + _mappingSettings.MetadataSettings.FileCreatedDate + StringEnum.Instance.XmlInvalidDateCreatedLog;
                                     }
                                     break;
-                                case MetadataSystemDateUpdateOptions.Script:
+                                case SystemDateUpdateOptions.UseFunction:
                                     _dtcreated = System.DateTime.MinValue;
                                     // An empty script records a no-value error and leaves the
                                     // created date at MinValue.
@@ -648,11 +648,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             {
                                 // Null explicitly clears the modified date to MinValue without
                                 // error.
-                                case MetadataSystemDateUpdateOptions.Null:
+                                case SystemDateUpdateOptions.None:
                                     _dtmodified = System.DateTime.MinValue;
                                     break;
-                                case MetadataSystemDateUpdateOptions.MetadataFile:
-                                case MetadataSystemDateUpdateOptions.MetadataFolder:
+                                case SystemDateUpdateOptions.FileSystem:
+                                case SystemDateUpdateOptions.CustomProperty:
                                     System.DateTime _dtXmlModifiedTime = System.DateTime.MinValue;
                                     if (_taskType != StringEnum.Instance.Migration)
                                     {
@@ -697,7 +697,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog(StringEnum.Instance.ApplicationTitle, StringEnum.Instance.UpdateModifiedDateLog, new object[] { _dtmodified.ToString(), _dtutc.ToString() });
                                     }
                                     break;
-                                case MetadataSystemDateUpdateOptions.Script:
+                                case SystemDateUpdateOptions.UseFunction:
                                     _dtmodified = System.DateTime.MinValue;
                                     // An empty script records a no-value error and leaves the
                                     // modified date at MinValue.
@@ -735,7 +735,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         _errorMessage = StringEnum.Instance.KeywordHasNoValue;
                                     }
                                     break;
-                                case MetadataSystemDateUpdateOptions.Keyword:
+                                case SystemDateUpdateOptions.MetadataFileColumn:
                                     _dtmodified = System.DateTime.MinValue;
                                     // Unlike the created-date method, null or empty metadata
                                     // records an error here, so the alternate modified date logic
@@ -790,7 +790,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 // The fixed date is parsed with the current culture only, without
                                 // the configured formats; the starting "now" value is kept until
                                 // the parse succeeds.
-                                case MetadataSystemDateUpdateOptions.Date:
+                                case SystemDateUpdateOptions.UseSpecifiedValue:
                                     try
                                     {
                                         _dtmodified = System.DateTime.Parse(_mappingSettings.MetadataSettings.FileModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
