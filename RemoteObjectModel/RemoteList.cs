@@ -47,6 +47,36 @@ namespace __n9571a7e38acef1757c493517
         public int GetBaseType() => _list.BaseType;
         public int GetItemCount() => _list.ItemCount;
         public string GetDefaultViewUrl() => _list.DefaultViewUrl;
+        public SPWeb GetWeb() => _list.ParentWeb;
+        public SPWeb GetParentWeb() => _list.ParentWeb;
+        public Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager GetRequestManager() => _list.RequestManager;
+        public string GetLocation() => _list.AbsoluteUrl;
+        public string GetUrl() => _list.AbsoluteUrl;
+        public string URL => _list.AbsoluteUrl;
+        public string RootFolderUrl() => _list.ServerRelativeUrl;
+        public string GetListName() => _list.Title;
+        public bool HasApprovalFeature() => _list.EnableModeration;
+        public bool IsContentApprovalEnabled() => _list.EnableModeration;
+        public bool HasFileVersioningFeature() => _list.EnableVersioning;
+        public bool IsVersioningEnabled() => _list.EnableVersioning;
+        public int GetTemplateType() => _list.ServerTemplate;
+        public int TemplateID => _list.ServerTemplate;
+        public bool IsDocumentLibrary() => _list.BaseType == 1;
+        public int ItemCount => _list.ItemCount;
+        public bool HasUniqueRoleAssignments() => _list.HasUniqueRoleAssignment();
+        public string GetName() => _list.Title;
+        public string Url => _list.AbsoluteUrl;
+        public string ListUrl() => _list.AbsoluteUrl;
+        public string FullUrl() => _list.AbsoluteUrl;
+        public string Path => _list.AbsoluteUrl;
+        public string DisplayName => _list.Title;
+        public string SPListName => _list.Title;
+        public int SPTemplateID => _list.ServerTemplate;
+        public int ListTemplateLocale => _list.Locale;
+        public SPWeb Web => _list.ParentWeb;
+        public string WebUrl => _list.ParentWeb.Url;
+        // The site collection the list belongs to, as its root web.
+        public SPWeb GetSite() => _list.ParentWeb.TopRoot;
 
         /// <summary>The list's fields, read once from the server.</summary>
         public RemoteFieldCollection __nec6e1c77fb34b500939e1aa0()

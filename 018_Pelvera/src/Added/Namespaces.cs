@@ -36,6 +36,7 @@ namespace Pelvera.SharePoint.Remoting.RequestHandling.Queries { }
 namespace Pelvera.SharePoint.Remoting.RequestManagement.Utils { }
 namespace Pelvera.SharePoint.Remoting.ResponseManagement { }
 namespace Pelvera.SharePoint.Remoting.RetryFramework { }
+namespace Pelvera.SharePoint.Remoting.SPInfo { }
 namespace Pelvera.SharePoint.Remoting.SearchManagement { }
 namespace Pelvera.SharePoint.Remoting.Security { }
 namespace Pelvera.SharePoint.Remoting.SecurityManagement { }
@@ -107,6 +108,7 @@ namespace Pelvera.XPlica.Exporting.DAL { }
 namespace Pelvera.XPlica.Exporting.DMS { }
 namespace Pelvera.XPlica.Exporting.DMSManagement { }
 namespace Pelvera.XPlica.Exporting.DataManagement { }
+namespace Pelvera.XPlica.Exporting.Enums { }
 namespace Pelvera.XPlica.Exporting.FileManagement { }
 namespace Pelvera.XPlica.Exporting.FileStore.Read { }
 namespace Pelvera.XPlica.Exporting.FileStore.Write { }

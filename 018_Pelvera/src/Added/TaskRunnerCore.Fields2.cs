@@ -14,6 +14,22 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         // The run's current source and destination lists (IXPlicaList: see the project file).
         private IXPlicaList _sourceList;
         private IXPlicaList _destinationList;
+        // The client of the program's server service on the destination web (TaskRunnerCore.26 holds the source web's).
+        private SOM.SPMetadataRemoteUpdater _x64updater;
+        // The run's source and destination webs and their connections: the program's web model and request manager (032).
+        private SPWeb _sourceWeb;
+        private SPWeb _destinationWeb;
+        private RequestManager _sourceRequestManager;
+        private RequestManager _destinationRequestManager;
+        // The destination item the current source item is copied to.
+        private Pelvera.SharePoint.Remoting.SPListItem _targetItem;
+        // The source web's alerts, read through the service client to be created on the destination.
+        private List<AlertDetail> _alerts;
+        private string _sourceTopSiteUrl;
+        private string _destinationTopSiteUrl;
+        // The run's overall item count and size, for its progress.
+        private ulong _overallItemsToProcess;
+        private ulong _overallSize;
         private DataRow _metadataRuleRow;
         private int _index;
         private ExportResult _exportResult = ExportResult.TaskNotStarted;

@@ -12,6 +12,8 @@ Namespace Pelvera.SharePoint.Remoting
         ConnectedThroughCollator = 0
         ConectedThroughProduct = 1
         ConnectedThroughProductWithoutWS = 2
+        ' The list exporter (013) connects its remote clients this way.
+        ADO = 3
     End Enum
 
 #End Region
@@ -332,6 +334,26 @@ Namespace Pelvera.SharePoint.Remoting
         SharePoint2007 = 1
         SharePoint2010 = 2
         SharePoint2013 = 3
+        ' The names 013's list exporter (and 018) compare a server's family with.
+        Unknown = -1
+        Foundation2010 = SharePoint2010
+        SP2010ODB = 4
+        ' The short names the migrator engine (018) compares a server's family with.
+        SP2007 = SharePoint2007
+        SP2010 = SharePoint2010
+        SP2013 = SharePoint2013
+        MOSS2007 = SharePoint2007
+        Sps2010 = SharePoint2010
+        SharepointServer2010 = SharePoint2010
+        MOSS2010 = SharePoint2010
+        SPVersion2013 = SharePoint2013
+        ' ... and by the server's major version number (11: 2003, 12: 2007, 14: 2010, 15: 2013).
+        OW11 = SharePoint2003
+        OW12 = SharePoint2007
+        OW14 = SharePoint2010
+        OW15 = SharePoint2013
+        SP14 = SharePoint2010
+        SP15 = SharePoint2013
     End Enum
 
     Public Enum SPVersionType

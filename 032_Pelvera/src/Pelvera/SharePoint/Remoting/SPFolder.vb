@@ -735,6 +735,19 @@ Namespace Pelvera.SharePoint.Remoting
             End Get
         End Property
 
+        ''' <summary>The containing list and the parent folder under the names the migrator engine (part 018) reads them.</summary>
+        Public ReadOnly Property ListObject() As SPList
+            Get
+                Return _List
+            End Get
+        End Property
+
+        Public ReadOnly Property ParentPath() As SPFolder
+            Get
+                Return ParentFolder
+            End Get
+        End Property
+
 #Region " Methods for loading metadata from the server "
 
         Friend Sub LoadProperties()

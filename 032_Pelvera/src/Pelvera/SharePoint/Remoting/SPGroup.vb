@@ -45,6 +45,13 @@ Namespace Pelvera.SharePoint.Remoting
             End Get
         End Property
 
+        ' The group's name under the name the migrator engine (part 018) reads it.
+        Public ReadOnly Property Title() As String
+            Get
+                Return Name
+            End Get
+        End Property
+
         ''' <summary>
         ''' Gets the ID of the owner of this group
         ''' </summary>

@@ -147,6 +147,18 @@ Partial Public Class SPList
             Return m_parentWeb
         End Get
     End Property
+    ' The parent web under the name the migrator engine (part 018) reads it.
+    Public ReadOnly Property ParentListWeb() As SPWeb
+        Get
+            Return m_parentWeb
+        End Get
+    End Property
+    ' The parent web's Url under the name the migrator engine (part 018) reads it.
+    Public ReadOnly Property WebUrl() As String
+        Get
+            Return m_parentWeb.Url
+        End Get
+    End Property
     Public ReadOnly Property RequestManager() As HttpRequestManager Implements IRemoteObject.RequestManager
         Get
             Return m_parentWeb.RequestManager

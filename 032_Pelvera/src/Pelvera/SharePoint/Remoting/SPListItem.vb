@@ -215,6 +215,13 @@ Namespace Pelvera.SharePoint.Remoting
             End Get
         End Property
 
+        ''' <summary>The containing list under the name the migrator engine (part 018) reads it.</summary>
+        Public ReadOnly Property ParentList() As SPList
+            Get
+                Return _list
+            End Get
+        End Property
+
         Public ReadOnly Property Name() As String
             Get
                 Return _name

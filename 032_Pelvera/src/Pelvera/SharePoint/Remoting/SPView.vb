@@ -633,6 +633,19 @@ Namespace Pelvera.SharePoint.Remoting
             End Get
         End Property
 
+        ''' <summary>The family and the major version under the names the migrator engine (part 018) reads them.</summary>
+        Public ReadOnly Property VersionFamily() As SPVersionFamily
+            Get
+                Return Family
+            End Get
+        End Property
+
+        Public ReadOnly Property MajorComponent() As Integer
+            Get
+                Return ___major
+            End Get
+        End Property
+
         ''' <summary>
         ''' Starts as Site. Only code in this assembly can change it.
         ''' </summary>

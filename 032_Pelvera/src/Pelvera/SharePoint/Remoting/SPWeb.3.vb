@@ -463,6 +463,66 @@ Partial Public Class SPWeb
         End Get
     End Property
 
+    ''' <summary>The web's Url under the names the migrator engine (part 018) reads it.</summary>
+    Public ReadOnly Property FullUrl As String
+        Get
+            Return _Url
+        End Get
+    End Property
+
+    Public ReadOnly Property WebUrl As String
+        Get
+            Return _Url
+        End Get
+    End Property
+
+    Public ReadOnly Property Path As String
+        Get
+            Return _Url
+        End Get
+    End Property
+
+    Public ReadOnly Property AbsoluteURL As String
+        Get
+            Return _Url
+        End Get
+    End Property
+
+    ''' <summary>The path part of the web's Url ("/sites/a"; "/" for a host root), as the migrator engine (part 018) reads it.</summary>
+    Public ReadOnly Property ServerRelativeUrl As String
+        Get
+            Dim address As Uri = Nothing
+            If Not Uri.TryCreate(_Url, UriKind.Absolute, address) Then
+                Return String.Empty
+            End If
+            Dim path As String = address.AbsolutePath
+            If path.Length > 1 Then
+                path = path.TrimEnd("/"c)
+            End If
+            Return path
+        End Get
+    End Property
+
+    Public ReadOnly Property RelativeUrl As String
+        Get
+            Return ServerRelativeUrl
+        End Get
+    End Property
+
+    ''' <summary>The family of the web's server version under the name the migrator engine (part 018) reads it.</summary>
+    Public ReadOnly Property SPVersion As SPVersionFamily
+        Get
+            Return Version.Family
+        End Get
+    End Property
+
+    ''' <summary>The web's Title under the name the migrator engine (part 018) reads it.</summary>
+    Public ReadOnly Property DisplayName As String
+        Get
+            Return _Title
+        End Get
+    End Property
+
     Public ReadOnly Property Description As String
         Get
             Return _Description

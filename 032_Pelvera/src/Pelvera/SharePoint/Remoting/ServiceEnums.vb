@@ -145,6 +145,8 @@ Namespace Pelvera.SharePoint.Remoting.Search
         EnterpriseSearch
         StandardSearch
         None
+        ' The search service 013's list exporter starts with.
+        ManagedSearchService
     End Enum
 
     Public Enum QueryType

@@ -14,7 +14,7 @@ using Pelvera.Windows.Application.Logging;
 
 using Pelvera.XPlica.Exporting;
 using Pelvera.XPlica.Exporting.Model;
-using Pelvera.XPlica.Exporting.Model.WebParts;
+using static Pelvera.XPlica.Exporting.Model.WebParts;
 using Pelvera.XPlica.Exporting.Properties;
 
 using Pelvera.XPlica.Exporting.XPlicaGlobalListManagement;

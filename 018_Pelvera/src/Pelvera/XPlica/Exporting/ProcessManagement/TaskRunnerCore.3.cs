@@ -23,7 +23,7 @@ using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Model;
 using Pelvera.XPlica.Model.Product;
 using Pelvera.XPlica.Exporting.UpgradeManagement;
-using Pelvera.XPlica.Exporting.Model.WebParts;
+using static Pelvera.XPlica.Exporting.Model.WebParts;
 using Microsoft.SharePoint.Client.Taxonomy;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 

@@ -18,12 +18,15 @@ using Pelvera.DMS;
 using System.Xml;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using Microsoft.SharePoint.Client;
+using File = System.IO.File;
 using Pelvera.XPlica.Exporting.Workflows;
 using Pelvera.XPlica.Exporting.ContentManagement.SyncFileManagement;
 using Pelvera.XPlica.Exporting.MappingResolverAssets;
 using System.Windows.Forms;
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
+    // The import allowance of the foundation (017), not the export allowance of Pelvera.XPlica (035) that the enclosing namespace finds first.
+    using EvalRestrictor = Pelvera.Windows.Application.Usage.EvalRestrictor;
     public partial class TaskRunnerCore : TaskRunnerBase, ITaskRunner
     {
         #region Public Methods

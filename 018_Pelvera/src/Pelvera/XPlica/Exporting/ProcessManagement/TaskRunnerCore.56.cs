@@ -1,4 +1,5 @@
 using Microsoft.SharePoint.Client;
+using File = System.IO.File;
 using Microsoft.SharePoint.Client.Taxonomy;
 using System;
 using System.Collections.Generic;
@@ -21,6 +22,8 @@ using Pelvera.XPlica.Exporting.SOM;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
+    // The import allowance of the foundation (017), not the export allowance of Pelvera.XPlica (035) that the enclosing namespace finds first.
+    using EvalRestrictor = Pelvera.Windows.Application.Usage.EvalRestrictor;
     public partial class TaskRunnerCore : TaskRunnerBase, ITaskRunner
     {
         #region "Class Members"

@@ -25,6 +25,7 @@ using Pelvera.XPlica.Versions;
 using Pelvera.Reporting;
 using Pelvera.XPlica.Diagnostics;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
+using SiteCreationDetails = Pelvera.XPlica.Exporting.XPlicaListManagement12.SiteCreationDetails;
 using Pelvera.XPlica.Reporting.ExcelReporting12;
 using Pelvera.XPlica.Exporting.Reports;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;

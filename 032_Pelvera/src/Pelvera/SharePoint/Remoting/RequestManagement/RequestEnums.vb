@@ -181,6 +181,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Page
         SiteCollection
         Document
+        ' The kinds 013's list exporter tells a url apart by: a folder of a web, a document of a library.
+        WebFolder
+        DocumentLibraryItem
     End Enum
 
     Public Enum RequestType

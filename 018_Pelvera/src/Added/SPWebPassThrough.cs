@@ -1,0 +1,27 @@
+// The program's web, list and version model (part 032) under the names the engine's files read it.
+using System;
+using Pelvera.SharePoint.Remoting;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    internal static class SPWebPassThrough
+    {
+        /// <summary>The web's list as the run holds it (null when the web has no such list).</summary>
+        private static IXPlicaList Wrap(SPList list) => list != null ? new IXPlicaList(list) : null;
+
+        public static string GetUrl(this SPWeb web) => web.Url;
+        public static SPVersion GetVersion(this SPWeb web) => web.Version;
+        public static string GetWebUrl(this SPWeb web) => web.Url;
+        public static IXPlicaList GetListByName(this SPWeb web, string title) => Wrap(web.Lists[title]);
+        public static IXPlicaList GetListByID(this SPWeb web, Guid id) => Wrap(web.Lists[id]);
+        public static IXPlicaList GetListById(this SPWeb web, Guid id) => Wrap(web.Lists[id]);
+        public static SPWeb GetWeb(this SPList list) => list.ParentWeb;
+        public static string GetListUrl(this SPList list) => list.AbsoluteUrl;
+        public static SPVersionFamily GetVersionFamily(this SPVersion version) => version.Family;
+        public static SPVersionFamily GetFamily(this SPVersion version) => version.Family;
+        public static SPVersionFamily GetSharePointVersion(this SPVersion version) => version.Family;
+        public static SPVersion GetServerInfo(this SPWeb web) => web.Version;
+        public static SPVersion GetWebMode(this SPWeb web) => web.Version;
+        public static Microsoft.SharePoint.Client.ClientContext GetClientContext(this RequestManager requestManager, string url) => requestManager.CreateClientContext(url);
+    }
+}
