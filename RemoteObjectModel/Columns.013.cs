@@ -49,6 +49,20 @@ namespace __n9571a7e38acef1757c493517
         {
         }
 
+        /// <summary>The columns as the non-generic collection 013's engine walks them in.</summary>
+        public static explicit operator System.Collections.CollectionBase(__n456d25e4a4fa10c95adecd8b columns)
+        {
+            return new ColumnItems(columns);
+        }
+
+        private sealed class ColumnItems : System.Collections.CollectionBase
+        {
+            internal ColumnItems(IEnumerable<ColumnDefinition> columns)
+            {
+                foreach (ColumnDefinition column in columns) InnerList.Add(column);
+            }
+        }
+
         public __n456d25e4a4fa10c95adecd8b(SPFieldCollection fields)
         {
             foreach (SPField field in fields)
@@ -144,6 +158,12 @@ namespace __n9571a7e38acef1757c493517
         public SPWeb Web
         {
             get { return _web; }
+        }
+
+        /// <summary>The request manager of the node's web.</summary>
+        public Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager RequestManager
+        {
+            get { return _web.RequestManager; }
         }
 
         /// <summary>Resolves a user's name in the form asked for, through the node's web.</summary>

@@ -136,6 +136,8 @@ namespace Microsoft.SharePoint.Client
             values["Modified"] = DateTime.UtcNow.ToString("o");
             values["Editor"] = FieldValueStore.UserJson(user);
             values["File_x0020_Size"] = (content ?? new byte[0]).Length.ToString(CultureInfo.InvariantCulture);
+            values["File_x0020_Type"] = Path.GetExtension(rel).TrimStart('.');
+            if (values["CheckoutUser"] == null) values["CheckoutUser"] = JValue.CreateNull();
             list.Save();
         }
 

@@ -27,6 +27,11 @@ namespace App.ExportFilters
             return caml;
         }
 
+        /// <summary>Both rules (And), as the engine ListExporter joins two rule groups.</summary>
+        public static CompositeRule bm(CompositeRule first, CompositeRule second) { return RuleGroup.bz(new[] { first, second }); }
+        /// <summary>Either rule (Or).</summary>
+        public static CompositeRule bl(CompositeRule first, CompositeRule second) { return RuleGroup.xTt9XZ(new[] { first, second }); }
+
         public static implicit operator RuleExpression(CompositeRule rule)
         {
             return rule == null ? null : new RuleExpression(rule.caml);

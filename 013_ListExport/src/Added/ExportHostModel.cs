@@ -109,6 +109,12 @@ namespace ExportHostModel
             return GetSettingsPath();
         }
 
+        /// <summary>The folder the engine keeps its run tables (items, files, folders) in.</summary>
+        public static string B8dm8()
+        {
+            return GetSettingsPath();
+        }
+
         /// <summary>True for a name that holds none of the characters a file name cannot hold.</summary>
         public static bool IsValid(string name)
         {
@@ -133,5 +139,18 @@ namespace ExportHostModel
         {
             return GetCredentials(profileName);
         }
+    }
+}
+
+namespace ExportHostModel
+{
+    /// <summary>What the host is told by an export engine (ListExporter declares it; the host calls none of it yet).</summary>
+    public interface IExportCallbacks
+    {
+    }
+
+    /// <summary>The export handler the engine ListExporter creates for its run (none of its members are called).</summary>
+    public class mjAlQ
+    {
     }
 }

@@ -221,6 +221,56 @@ namespace ListExport
             WriteText(value);
         }
 
+        public void EndRow()
+        {
+            WriteRow();
+        }
+
+        /// <summary>The number of sub-site levels the exporter's path column leaves out.</summary>
+        internal int SubSiteOffset;
+
+        // The row steps under the names the engine's item rows call them by (its xmlHelper): a field of the
+        // exporter's own, the row's start with those fields, one value per column, the row's end.
+        public void AddField(string header, object value)
+        {
+            SetValue(header, value);
+        }
+
+        /// <summary>True while the file takes rows (it was opened).</summary>
+        internal bool UpdateOnly
+        {
+            get { return _isSuccess; }
+        }
+
+        internal void UpdateStartTag()
+        {
+            WriteFooter();
+        }
+
+        internal void CloseXMLTag()
+        {
+            Flush();
+            rowValues.Clear();
+            ItemCounter++;
+            HasPendingRowCount = true;
+        }
+
+        /// <summary>True when rows were written since the exporter last took the count.</summary>
+        internal bool HasPendingRowCount;
+
+        internal int RowCount
+        {
+            get { return ItemCounter - 1; }
+        }
+
+        internal List<string> ColumnList
+        {
+            get { return columnKeys; }
+        }
+
+        /// <summary>Columns the exporter leaves out of the rows.</summary>
+        internal readonly List<string> ExcludedColumns = new List<string>();
+
         /// <summary>The folder path with its trailing separator.</summary>
         internal static string AddSlashtoPath(string path)
         {

@@ -46,5 +46,20 @@ namespace App.ExportFilters
         {
             WriteCsvFile();
         }
+
+        /// <summary>
+        /// The rows of a batch sheet by their first column (the url to export); false where the sheet can't be read.
+        /// </summary>
+        public bool GetExportItemsFromBatch(string fileName, string sheetName, out System.Collections.Hashtable items)
+        {
+            items = new System.Collections.Hashtable();
+            if (!Open(fileName, sheetName)) return false;
+            foreach (DataRow row in Table.Rows)
+            {
+                string key = System.Convert.ToString(row[0]);
+                if (!items.ContainsKey(key)) items.Add(key, row);
+            }
+            return true;
+        }
     }
 }

@@ -1,5 +1,5 @@
 // Fields of the engine ListExporter (ExportJobBase half) and its nested handlers that the class reads and writes and no
-// file declares; each typed from its uses. Out of the build with the engine until it compiles (see the csproj).
+// file declares; each typed from its uses (several are the same value under the names the halves read it by).
 global using ExportEnvironment = __n9571a7e38acef1757c493517.ExportContext;
 using System;
 using System.Collections;
@@ -40,12 +40,14 @@ namespace ListExport
         private DataRow _DttRow;
         private FieldSpec _entityTypeColumn;
         private string _existingFileType;
-        private ExportResult _exitStatus;
+        /// <summary>The export's outcome (fe) under the name RunTask reads it by.</summary>
+        private ExportResult _exitStatus { get { return fe; } set { fe = value; } }
         private ExportWriterBase _exportedFile;
         private string _exportedFileName;
         private string _exportError;
         private ExportHostModel.mjAlQ _exportHandler;
-        private TaskSettings _exportSettings;
+        /// <summary>The task's settings (_taskoptions, loaded by RunTask) under the names the export steps read them by.</summary>
+        private TaskSettings _exportSettings { get { return _taskoptions; } set { _taskoptions = value; } }
         private bool _hasFileLength;
         private bool _hasFolderLength;
         private DataTable _HistoryLogDs;
@@ -56,7 +58,8 @@ namespace ListExport
         private int _iSubFileIndex;
         private DataTable _ItemTable;
         private int _iTotalInserted;
-        private List<Pelvera.SPListX.Exporting.Model.ListViewInformation> _listviewInfo;
+        /// <summary>The views exported so far (ListViews, set up by the constructor) under the name the metadata step reads them by.</summary>
+        private List<Pelvera.SPListX.Exporting.Model.ListViewInformation> _listviewInfo { get { return ListViews; } set { ListViews = value; } }
         private DataSet _LogDs;
         private int _maxFileLength;
         private int _maxFolderNameLength;
@@ -70,7 +73,7 @@ namespace ListExport
         private bool _processComplete;
         private string _ProgressBarArg;
         private int _ReadStatus;
-        private DataTable _siteGroupingHashTable;
+        private Hashtable _siteGroupingHashTable = new Hashtable();
         private string _siteURL;
         private int _SPDeletedListItems;
         private double _SPDownloadSizePerSec;
@@ -86,7 +89,7 @@ namespace ListExport
         private int _statis_itemsCount;
         private int _statis_listsCount;
         private int _statis_successlists;
-        private List<string> _statistics_Metadata;
+        private List<string> _statistics_Metadata = new List<string>();
         private string _strComURL;
         private string _strDestination;
         private string _strDTTRandNum;
@@ -123,8 +126,10 @@ namespace ListExport
         private DataTable _VerHistoryTable;
         private DataRow attachmentRow;
         private DataTable attachmentTable;
-        private bool bol;
-        private bool bom;
+        /// <summary>True once the run is ready to export (isReady) under the name the export steps read it by.</summary>
+        private bool bol { get { return isReady; } set { isReady = value; } }
+        /// <summary>The cancellation (_abTask, set by CancelTask) under the names the export steps read it by.</summary>
+        private bool bom { get { return _abTask; } set { _abTask = value; } }
         private int bon;
         private int boo;
         private int bWxRE;
@@ -136,7 +141,7 @@ namespace ListExport
         private FieldSpec createdByColumn;
         private FieldSpec createdColumn;
         private DateTime createdDate;
-        private ICredentials creds;
+        private ICredentials creds { get { return _credentials; } set { _credentials = value; } }
         private string currentColumnName;
         private string currentExtension;
         private string currentFileName;
@@ -190,7 +195,7 @@ namespace ListExport
         private DateTime exportEndTime;
         private bool exportFailed;
         private string exportMode;
-        private TaskSettings ExportSettings;
+        private TaskSettings ExportSettings { get { return _taskoptions; } set { _taskoptions = value; } }
         private string exportSourceType;
         private DateTime exportStartTime;
         private ExportWriterBase exportWriter;
@@ -239,7 +244,7 @@ namespace ListExport
         private bool isEnabled;
         private bool isReady;
         private bool isRuleApplied;
-        private bool isStopped;
+        private bool isStopped { get { return _abTask; } set { _abTask = value; } }
         private string itemAbsoluteUrl;
         private string itemCondition;
         private int itemCount;
@@ -560,7 +565,7 @@ namespace ListExport
         partial class ItemExporter
         {
             private __n9571a7e38acef1757c493517.ExportContext sourceList;
-            private __n9571a7e38acef1757c493517.ViewInfo view;
+            private __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view;
         }
 
         partial class SearchResultExporter
@@ -626,10 +631,11 @@ namespace ListExport
 {
     public partial class ListExporter
     {
-        private ExportWriterBase A8vZiZ;
+        /// <summary>The metadata file's writer (_exportedFile) under the name the closing step closes it by.</summary>
+        private ExportWriterBase A8vZiZ { get { return _exportedFile; } set { _exportedFile = value; } }
         private ExportWriterBase ExcelAccessStreamer;
         private DataTable gw;
-        private TaskSettings he;
+        private TaskSettings he { get { return _taskoptions; } set { _taskoptions = value; } }
         private DataTable hf;
         private string QHQfc;
         private DataTable searchResultTable;

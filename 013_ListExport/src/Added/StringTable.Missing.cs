@@ -202,5 +202,6 @@ namespace ListExport
         internal static string ΰ() => nameof(ΰ);
         internal static string γ() => nameof(γ);
         internal static string ε() => nameof(ε);
+        internal static string ReadRequestParity() => nameof(ReadRequestParity);
     }
 }

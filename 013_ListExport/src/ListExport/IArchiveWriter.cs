@@ -5,7 +5,7 @@ namespace ListExport
     /// <summary>
     /// Writes exported files into a package opened by OpenOrCreate.
     /// </summary>
-    internal interface IArchiveWriter
+    internal partial interface IArchiveWriter
     {
         void OpenOrCreate(string packagePath);
         /// <summary>

@@ -5,7 +5,7 @@ namespace ListExport
 	/// <summary>
 	/// Tells which kind of list entry a handler exports.
 	/// </summary>
-	public interface IListItemExportHandler
+	public partial interface IListItemExportHandler
 	{
         //
         // Summary:

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Data;
 using Pelvera.SPListX;
 using Pelvera.SPListX.Exporting;
-using Pelvera.SharePoint.Remoting.Logging;
 using Pelvera.SPListX.Exporting.Model;
 using System.Net;
 using System.IO;

@@ -15,9 +15,7 @@ namespace ListExport
 
     using ExportModel;
 
-    using ListSchema;
 
-    using SearchModel;
 
     using Pelvera.SharePoint.Remoting.RequestManagement;
 
@@ -402,7 +400,7 @@ namespace ListExport
         /// Label for an exported item; index -1 marks a plain library URL that is shown without a
         /// numbered suffix.
         /// </summary>
-        private struct ExportItemInfo
+        private partial struct ExportItemInfo
         {
             private readonly int index;
 
@@ -584,8 +582,8 @@ namespace ListExport
                 this.initialHierarchyLevel = treeViewHierarchyLevel;
                 this.exportOptions = this.owner.ExportOptions;
                 this.contextPrefix = contextPrefix;
-                this.sourceContext = this.owner.Environment.GetSiteContext();
-                this.environment = this.owner.Environment;
+                this.sourceContext = this.owner.ExportEnvironment.GetSiteContext();
+                this.environment = this.owner.ExportEnvironment;
 
                 this.viewQuery = new ViewQueryBuilder();
                 if (view != null)

@@ -236,7 +236,7 @@ namespace ListExport
             /// </summary>
             /// <param name="query">Instance of query for export</param>
             /// <returns>Query object with fields which has to be retrieved also their values have to fetch</returns>
-            public __n9571a7e38acef1757c493517.Query GetQueryString(ref __n9571a7e38acef1757c493517.Query query)
+            public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 GetQueryString(ref __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 query)
             {
                 // For SPO and newer the query text is prefixed, while older servers take the query
                 // as is.
@@ -322,7 +322,7 @@ namespace ListExport
             /// <param name="view">View of the source list</param>
             /// <param name="destinationUrl">Destination of the export</param>
             /// <param name="parentENodePath">Path of the parent node</param>
-            public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.ViewInfo view, string destinationUrl, string parentENodePath)
+            public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
             {
                 // Initializing variables declared at global level.
                 runner = runnerCore;

@@ -203,7 +203,7 @@ namespace ListExport
                             // When this web check holds for a non-folder entity, the item is
                             // logged and false is returned; the finally block still applies any
                             // folder times that were collected.
-                            if (spWeb != null && spWeb.__n7833a596e91f83b1fc5ecb62() && !isFolder)
+                            if (spWeb != null && spWeb.IsHidden() && !isFolder)
                             {
                                 Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadText312(), StringTable.ReadText106(), string.Format(StringTable.ReadText313(), spWeb.BYp5WZ()));
                                 return false;

@@ -27,6 +27,10 @@ namespace Pelvera.SPListX.Exporting.Model
         [System.Xml.Serialization.XmlAttribute("DomainName")]
         public String DomainName { get; set; }
 
+        /// <summary>The domain under the name the list exporter's user lookups match it by.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public String ADGroupName { get { return DomainName; } set { DomainName = value; } }
+
         [System.Xml.Serialization.XmlAttribute("ServerName")]
         public String ServerName { get; set; }
 

@@ -24,7 +24,10 @@ namespace Pelvera.SPListX.Exporting.Model
             ByID,
 
             // 014's name for the mode whose results come from the task's own items file.
-            FileContents = BrowseMode
+            FileContents = BrowseMode,
+
+            // The engine ListExporter's search by a site query (its batch settings decide the file names).
+            SPSiteSyntax
 
         }
 

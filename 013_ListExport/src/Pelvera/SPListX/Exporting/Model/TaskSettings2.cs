@@ -202,6 +202,8 @@ namespace Pelvera.SPListX.Exporting.Model
             // The same members under the names the export pages use.
             All = AllVersions,
             Latest = LatestVersion,
+            // The engine ListExporter's name for the latest version only.
+            ExportLatestVersionOnly = LatestVersion,
             // 014's names: a version range, a date range, major versions only (version id a multiple
             // of 512), and the current version.
             RangeOfVersion = SpecificVersions,

@@ -1,0 +1,157 @@
+// The program's own remote object model (hashed namespace, declared nowhere in the first commit) as the list
+// exporter's view requests and item handlers (IListItemExportHandler) use it: a list view, the query an item request
+// is made with, and one collected item of a request (ExportModel). Written from the engine ListExporter's calls, over
+// 032's SPView.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Xml;
+using Pelvera.SharePoint.Remoting;
+
+namespace __n9571a7e38acef1757c493517
+{
+    /// <summary>A view of a list.</summary>
+    public class __nbe7a1d185e6dabc5b06fcc62
+    {
+        private readonly SPView _view;
+
+        public __nbe7a1d185e6dabc5b06fcc62(SPView view)
+        {
+            _view = view;
+        }
+
+        /// <summary>The 032 view behind this one.</summary>
+        public SPView View
+        {
+            get { return _view; }
+        }
+
+        public string GetTitle() { return _view.Title; }
+        public string BYp5WZ() { return _view.Title; }
+        public bool IsHidden() { return _view.Hidden; }
+        public Guid GetId() { return _view.ID; }
+        public Guid __n75d6f53eed260574c386292f() { return _view.ID; }
+
+        public __n0d77f28bb91e25be3b67b950 GetQuery() { return iNqwMZ(); }
+        public string GetViewFields() { return __n7833a596e91f83b1fc5ecb62(); }
+
+        /// <summary>The view's query.</summary>
+        public __n0d77f28bb91e25be3b67b950 iNqwMZ()
+        {
+            __n0d77f28bb91e25be3b67b950 query = new __n0d77f28bb91e25be3b67b950();
+            query.iNo03Z(_view.Query == null ? string.Empty : _view.Query.Query);
+            return query;
+        }
+
+        /// <summary>The view's fields as a ViewFields fragment.</summary>
+        public string __n7833a596e91f83b1fc5ecb62()
+        {
+            XmlElement node = _view.xml;
+            if (node == null) return string.Empty;
+            foreach (XmlNode child in node.ChildNodes)
+            {
+                if (child.LocalName == "ViewFields") return child.InnerXml;
+            }
+            return string.Empty;
+        }
+    }
+
+    /// <summary>The CAML query, view fields and query options an item request is made with.</summary>
+    public class __n0d77f28bb91e25be3b67b950
+    {
+        public string QueryText { get; private set; }
+        public string ViewFields { get; private set; }
+        public string QueryOptions { get; private set; }
+
+        public __n0d77f28bb91e25be3b67b950()
+        {
+            QueryText = string.Empty;
+            ViewFields = string.Empty;
+            QueryOptions = string.Empty;
+        }
+
+        /// <summary>Sets the CAML query (its Where/OrderBy part).</summary>
+        public void iNo03Z(string query) { QueryText = query ?? string.Empty; }
+        public void SetQuery(string query) { iNo03Z(query); }
+        /// <summary>The CAML query.</summary>
+        public string iNqwMZ() { return QueryText; }
+        public string GetText() { return QueryText; }
+        /// <summary>Sets the view fields.</summary>
+        public void __nd0dc69db8dcfebf47986b5ae(string viewFields) { ViewFields = viewFields ?? string.Empty; }
+        public void SetViewFields(string viewFields) { __nd0dc69db8dcfebf47986b5ae(viewFields); }
+        public void SetQueryOptions(string options) { QueryOptions = options ?? string.Empty; }
+    }
+}
+
+namespace ExportModel
+{
+    /// <summary>One item a list request collected: its url, list and item ids, values and item node.</summary>
+    public class ExportItemResult
+    {
+        public ExportItemResult(string url, string path, string listId, string itemId, IDictionary fieldValues, XmlElement itemElement, bool isFolder)
+        {
+            Url = url;
+            Path = path;
+            ListId = listId;
+            ItemId = itemId;
+            FieldValues = fieldValues;
+            ItemElement = itemElement;
+            IsFolder = isFolder;
+        }
+
+        public string Url { get; private set; }
+        public string Path { get; private set; }
+        public string ListId { get; private set; }
+        public string ItemId { get; private set; }
+        public IDictionary FieldValues { get; private set; }
+        public XmlElement ItemElement { get; private set; }
+        public bool IsFolder { get; private set; }
+        /// <summary>Set when the request was stopped before this item.</summary>
+        public bool Cancelled { get; set; }
+
+        public bool IsCancelled() { return Cancelled; }
+        public string GetItemPath() { return Path; }
+        public string Vr9RTZ() { return Path; }
+        public string yOvfbZ() { return Url; }
+        public string GetListId() { return ListId; }
+        public string __n8de5f258ea26856270be522a() { return ListId; }
+        public string GetItemId() { return ItemId; }
+        public string __nf457fafc7f1021add2ce0ef8() { return ItemId; }
+        public IDictionary GetFieldValues() { return FieldValues; }
+        /// <summary>The item's level in the folder tree.</summary>
+        public string zlo9I() { return Level.ToString(System.Globalization.CultureInfo.InvariantCulture); }
+        public int Level { get; set; }
+        public IDictionary __n314288376d006b03f9e8c2b5() { return FieldValues; }
+        public XmlElement GetItemElement() { return ItemElement; }
+        public object GetRawData() { return ItemElement; }
+        public bool __n51b0e44f0f36780eba9f2d55() { return IsFolder; }
+    }
+
+    /// <summary>The first result of a request: it carries the number of items the request will collect.</summary>
+    public class ListItemFileResult : ExportItemResult
+    {
+        private readonly int totalCount;
+
+        public ListItemFileResult(int totalCount)
+            : base(string.Empty, string.Empty, string.Empty, string.Empty, null, null, false)
+        {
+            this.totalCount = totalCount;
+        }
+
+        public int GetTotalCount() { return totalCount; }
+    }
+
+    /// <summary>The closing result of a request: the request's outcome code.</summary>
+    public class __nac89c6f4c3baaaebcfa10cd7 : ExportItemResult
+    {
+        private readonly int resultCode;
+
+        public __nac89c6f4c3baaaebcfa10cd7(int resultCode)
+            : base(string.Empty, string.Empty, string.Empty, string.Empty, null, null, false)
+        {
+            this.resultCode = resultCode;
+        }
+
+        public int __nf39aa3e85a3b7f8f08a00fcd() { return resultCode; }
+    }
+}

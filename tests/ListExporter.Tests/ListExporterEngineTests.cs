@@ -1,0 +1,138 @@
+using System;
+using System.IO;
+using System.Net;
+using System.Reflection;
+using ListExport;
+using Pelvera.SharePoint.Remoting;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+using Pelvera.SPListX.Exporting.Model;
+using Pelvera.Windows.Application;
+using Pelvera.Windows.Application.Usage;
+using Xunit;
+
+namespace ListExporter.Tests
+{
+    /// <summary>
+    /// The engine ListExporter (its ExportJobBase half) exporting a library of the stand-in site. Nothing in the
+    /// program starts the engine yet, so the tests set up what RunTask and the request steps leave it with (the
+    /// task's settings and the list being exported) and start at its export steps.
+    /// </summary>
+    public class ListExporterEngineTests : IDisposable
+    {
+        private readonly StandInSite site = new StandInSite();
+        private readonly string output = Path.Combine(Path.GetTempPath(), "listexporter-engine-" + Guid.NewGuid().ToString("N"));
+        private readonly string work = Path.Combine(Path.GetTempPath(), "listexporter-work-" + Guid.NewGuid().ToString("N"));
+        private readonly string tasksRoot = Pelvera.SPListX.TaskBase.TasksRoot;
+
+        public ListExporterEngineTests()
+        {
+            // The engine keeps its run tables beside the saved tasks.
+            Pelvera.SPListX.TaskBase.TasksRoot = Path.Combine(work, "Tasks");
+        }
+
+        private ListExport.ListExporter CreateExporter(TaskSettings settings, SPList list)
+        {
+            var credentials = new NetworkCredential(StandInSite.Login, StandInSite.Password, StandInSite.Domain);
+            var exporter = new ListExport.ListExporter(site.SiteUrl, site.SiteUrl, list.ID.ToString(), credentials, SPAuthenticationMode.Windows, false, false, "");
+            Set(exporter, "_taskoptions", settings);
+            Set(exporter, "drDtpZ", new __n9571a7e38acef1757c493517.ExportContext(list));
+            // The host's progress window listens to the engine's events.
+            var events = (App.Core.EventPublisher)typeof(ListExport.ListExporter).GetField("TaskRunnerEventSource", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(exporter);
+            events.MessageReceived += (sender, e) => { };
+            events.FlagChanged += (sender, value) => { };
+            events.LoadedChanged += (sender, value) => { };
+            events.PairReceived += (sender, e) => { };
+            return exporter;
+        }
+
+        [Fact]
+        public void EvaluationLimit_StopsTheExportOfAnObject()
+        {
+            SPList library = OpenLibrary();
+            var settings = new TaskSettings();
+            settings.FileOptions.ExportPhysicalFile = true;
+            Directory.CreateDirectory(output);
+            ListExport.ListExporter exporter = CreateExporter(settings, library);
+            Set(exporter, "ZLQ3L", ListExport.StringTable.ReadStringAt2820Len8());
+            Set(exporter, "KSsPu", library.Root.AbsoluteUrl + "/readme.txt");
+            Set(exporter, "hh", output);
+            exporter.PrepareOutputFolders();
+            Set(exporter, "isReady", true);
+            EvalTypeEnum edition = Product.EvalType;
+            double allowed = EvalRestrictor.MaximumAllowedFilesCount;
+            try
+            {
+                Product.EvalType = EvalTypeEnum.Eval;
+                EvalRestrictor.MaximumAllowedFilesCount = 0;
+
+                ListExport.ListExporter.ProcessState state = exporter.ExportRemoteObject("");
+
+                Assert.Equal(ListExport.ListExporter.ProcessState.Break, state);
+                Assert.Equal(ExportResult.InCompleteByEvalLimit, Get(exporter, "fe"));
+            }
+            finally
+            {
+                Product.EvalType = edition;
+                EvalRestrictor.MaximumAllowedFilesCount = allowed;
+            }
+        }
+
+        [Fact]
+        public void LibraryMetadata_IsWrittenToAnXmlFile()
+        {
+            SPList library = OpenLibrary();
+            var settings = new TaskSettings();
+            settings.Metadata.CreateMetadataFile = true;
+            settings.Metadata.MetadataFileFormat = MetadataOptions.MetadataFileType.XML;
+            settings.Metadata.MetadataFileExportPath = output;
+            Directory.CreateDirectory(output);
+            ListExport.ListExporter exporter = CreateExporter(settings, library);
+            // InitializeExport's own steps after it has counted the task's items (the items sheet is read through
+            // OLE DB, which Mono lacks): the run's tables and the column formats.
+            exporter.PrepareOutputFolders();
+            exporter.EnsureTemplateLoaded();
+
+            typeof(ListExport.ListExporter).GetMethod("ExportMetadata", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(__n9571a7e38acef1757c493517.ExportContext), typeof(Guid), typeof(string) }, null)
+                .Invoke(exporter, new object[] { new __n9571a7e38acef1757c493517.ExportContext(library), Guid.Empty, "" });
+            // The run's closing step closes the metadata file.
+            exporter.__n62b29913badc1e235d352426();
+
+            string metadataFile = Assert.Single(Directory.GetFiles(output));
+            var document = new System.Xml.XmlDocument();
+            document.Load(metadataFile);
+            Assert.Equal(System.Xml.XmlConvert.EncodeName(StandInSite.LibraryTitle), document.DocumentElement.Name);
+        }
+
+        /// <summary>The seeded library as 032's object model reads it (through a manager past its parity check).</summary>
+        private SPList OpenLibrary()
+        {
+            string fileUrl = string.Empty;
+            SPWeb web = site.CreateManager().Connect(site.SiteUrl, ref fileUrl, null);
+            foreach (SPList list in web.Lists)
+            {
+                if (list.Title == StandInSite.LibraryTitle) return list;
+            }
+            return null;
+        }
+
+        private static object Get(object target, string name)
+        {
+            return typeof(ListExport.ListExporter).GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(target);
+        }
+
+        private static void Set(object target, string name, object value)
+        {
+            FieldInfo field = typeof(ListExport.ListExporter).GetField(name, BindingFlags.Instance | BindingFlags.NonPublic);
+            if (field != null) { field.SetValue(target, value); return; }
+            typeof(ListExport.ListExporter).GetProperty(name, BindingFlags.Instance | BindingFlags.NonPublic).SetValue(target, value);
+        }
+
+        public void Dispose()
+        {
+            Pelvera.SPListX.TaskBase.TasksRoot = tasksRoot;
+            if (Directory.Exists(work)) Directory.Delete(work, true);
+            site.Dispose();
+            if (Directory.Exists(output)) Directory.Delete(output, true);
+        }
+    }
+}
