@@ -77,6 +77,17 @@ namespace __n9571a7e38acef1757c493517
         public string WebUrl => _list.ParentWeb.Url;
         // The site collection the list belongs to, as its root web.
         public SPWeb GetSite() => _list.ParentWeb.TopRoot;
+        // More of the 032 list's own properties under the names 018's TaskRunnerCore partials read them.
+        public SPFieldCollection Fields => _list.Fields;
+        public Guid Id => _list.ID;
+        public Guid ListGuid => _list.ID;
+        public string Name => _list.Name;
+        public string ListName => _list.Title;
+        public string ListTitle() => _list.Title;
+        public string AbsoluteUrl => _list.AbsoluteUrl;
+        public string GetServerRelativeUrl() => _list.ServerRelativeUrl;
+        // The list's server-relative path without its leading slash (the callers put one before it).
+        public string ListPath => (_list.ServerRelativeUrl ?? string.Empty).TrimStart('/');
 
         /// <summary>The list's fields, read once from the server.</summary>
         public RemoteFieldCollection __nec6e1c77fb34b500939e1aa0()
@@ -163,6 +174,11 @@ namespace __n9571a7e38acef1757c493517
         {
             get { return _field; }
         }
+
+        // The 032 field's names and type under the property names 018's TaskRunnerCore partials read them by.
+        public string Type => _field.Type;
+        public string InternalName => _field.InternalName;
+        public string DisplayName => _field.DisplayName;
 
         /// <summary>Display name.</summary>
         public string ytPx1Z()

@@ -38,6 +38,18 @@ namespace Pelvera.XPlica.Exporting.Model
             }
         }
 
+        /// <summary>Both conditions under an And node (the callers' Operator.And(left, right)).</summary>
+        public static Expression And(Expression left, Expression right)
+        {
+            return new And(new[] { left, right });
+        }
+
+        /// <summary>Both conditions under an Or node.</summary>
+        public static Expression Or(Expression left, Expression right)
+        {
+            return new Or(new[] { left, right });
+        }
+
         /// <summary>The CAML element of this operator.</summary>
         protected abstract string OpName { get; }
 

@@ -236,6 +236,7 @@ namespace Pelvera.XPlica.Exporting
         public const string Remarks = nameof(Remarks);
         public const string Result = nameof(Result);
         public const string RetryStatus = nameof(RetryStatus);
+        public const string Status = nameof(Status);
         public const string SECONDARYPARENTNOTFOUND = nameof(SECONDARYPARENTNOTFOUND);
         public const string Semicolon = nameof(Semicolon);
         public const string SEMICOLON = nameof(SEMICOLON);

@@ -213,6 +213,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public const string CT_MANAGED_METADATA_TIME_ZONE = nameof(CT_MANAGED_METADATA_TIME_ZONE);
         public const string CT_URL = nameof(CT_URL);
         public const string ERROR_LOG_CATEGORY = nameof(ERROR_LOG_CATEGORY);
+        public const string ErrorSetSystemFieldValue = nameof(ErrorSetSystemFieldValue);
+        public const string MethodUndoFile = nameof(MethodUndoFile);
+        public const string MethodUpdateMetadataValue = nameof(MethodUpdateMetadataValue);
     }
 
     internal static partial class CommonMessages

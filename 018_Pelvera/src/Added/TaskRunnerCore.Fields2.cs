@@ -14,6 +14,21 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         // The run's current source and destination lists (IXPlicaList: see the project file).
         private IXPlicaList _sourceList;
         private IXPlicaList _destinationList;
+        // The cache of the current list pair's fields and mapping (ListDetailsCache .4), made for each list pair by .56.
+        private ListDetailsCache _listCache;
+        // The property table of the source file or item being copied (032's SPFile/SPListItem Properties).
+        private System.Collections.Hashtable _propertiesTable;
+        // The folder query of the last qualified date range, rewritten per range.
+        private string _folderLastQualifiedQueryString;
+        // Workflow task and history lists already migrated in this run, by name or default view URL.
+        private List<string> _processedWorkflowTaskListCollection = new List<string>();
+        private List<string> _processedWorkflowHistorylistCollection = new List<string>();
+        // Groups this run created on the destination: group id to group name.
+        private Dictionary<string, string> _xplicaCreatedGroupCollection = new Dictionary<string, string>();
+        // The window the request managers show their sign-in prompts over, and the sign-in modes of both sites (032).
+        private System.Windows.Forms.Form _parentWindow;
+        private Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode _sourceAuthenticationMode;
+        private Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode _destinationAuthenticationMode;
         // The client of the program's server service on the destination web (TaskRunnerCore.26 holds the source web's).
         private SOM.SPMetadataRemoteUpdater _x64updater;
         // The run's source and destination webs and their connections: the program's web model and request manager (032).

@@ -47,6 +47,10 @@ namespace Pelvera.XPlica
         /// Content type metadata will be mapped to a content type column in SharePoint.
         /// </summary>
         SharePointColumn,
+        /// <summary>
+        /// Content type is taken from a column of the external metadata source (ListDetailsCache in 018).
+        /// </summary>
+        ExternalColumn,
     }
 
     /// <summary>
@@ -85,6 +89,10 @@ namespace Pelvera.XPlica
         /// Specified in the task.
         /// </summary>
         NotApplicable,
+        /// <summary>
+        /// Dates are taken from a column of the external metadata source (ListDetailsCache in 018).
+        /// </summary>
+        ExternalColumn,
     }
 
     /// <summary>
@@ -104,6 +112,10 @@ namespace Pelvera.XPlica
         /// Users will not get applied.
         /// </summary>
         NotApplicable,
+        /// <summary>
+        /// Users are taken from a column of the external metadata source (ListDetailsCache in 018).
+        /// </summary>
+        ExternalColumn,
     }
 
     /// <summary>

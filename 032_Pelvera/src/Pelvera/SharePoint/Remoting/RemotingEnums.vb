@@ -354,6 +354,21 @@ Namespace Pelvera.SharePoint.Remoting
         OW15 = SharePoint2013
         SP14 = SharePoint2010
         SP15 = SharePoint2013
+        ' The hosted (online) family, which 018's runners test for by these names; no server this model connects to reports it.
+        SharePointOnline = 5
+        SPOnline = SharePointOnline
+        SPO = SharePointOnline
+        Online = SharePointOnline
+        SPVersionFamily_Online = SharePointOnline
+        SPOnline2013 = SharePointOnline
+        SPOnlineRequest2013 = SharePointOnline
+        ' Further names 018's runners use for the on-premises families.
+        OSPS2007 = SharePoint2007
+        MOSSOrEarlier = SharePoint2007
+        SharePoint2010RTM = SharePoint2010
+        ' The names the importer's runner (010 TaskRunner.22) compares a server's family with.
+        VERSION_FAMILY_12 = SharePoint2007
+        VERSION_FAMILY_14 = SharePoint2010
     End Enum
 
     Public Enum SPVersionType

@@ -123,14 +123,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             return isViewDeleted;
         }
-        private bool IsRomWSAccessible
-        {
-            get
-            {
-                // Throws if PingReportServerWS returns null, because of the cast to bool.
-                return (bool)_destinationList.PingReportServerWS();
-            }
-        }
+        // IsRomWSAccessible: TaskRunnerCore.56 holds the fuller copy (the destination server-service client's answer),
+        // which MigratePermissions below reads.
 
         /// <summary>
         /// The isSiteLevelMigration argument is replaced by _isWebLevelPermission before use. All

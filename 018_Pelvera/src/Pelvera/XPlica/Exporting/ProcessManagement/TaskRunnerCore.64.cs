@@ -48,6 +48,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 		#endregion
 		
+		// The main version's copies of these members are TaskRunnerCore.60's (over its own log writers and fields); when .60 is
+		// built (MAIN_TASKRUNNERCORE defined in the project), these stay out.
+#if !MAIN_TASKRUNNERCORE
 		#region [ Internal Method ]
 
 		/// <summary>
@@ -281,6 +284,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		}
 		
 		#endregion
+#endif
 
 		#region [ Private Method ]
 

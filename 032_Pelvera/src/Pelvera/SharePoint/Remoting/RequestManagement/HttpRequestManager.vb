@@ -1906,6 +1906,15 @@ Public Class HttpRequestManager
         End Set
     End Property
 
+    ''' <summary>
+    ''' The scheme and host of the URL this manager connected to (empty before Connect); 018's
+    ''' runners put server-relative paths after it.
+    ''' </summary>
+    Public Function GetBaseURL() As String
+        If String.IsNullOrEmpty(_initialURL) Then Return String.Empty
+        Return New Uri(HttpUtility.UrlDecode(_initialURL)).GetLeftPart(UriPartial.Authority)
+    End Function
+
 
 #End Region
 
