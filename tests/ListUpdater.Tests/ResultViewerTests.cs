@@ -1,4 +1,5 @@
 using System.IO;
+using System.Linq;
 using Pelvera.DocKIT.AllList;
 using Pelvera.DocKIT.AllList.Updating;
 using Pelvera.DocKIT.AllList.Updating.Model;
@@ -33,7 +34,7 @@ namespace ListUpdater.Tests
                 Assert.Equal(1, details.TotalTaskErrorCount);
                 var library = (LibrarySettings.LibraryRow)viewer.LibrarySettingsSet.Library.Rows.Find("Lists/Contacts");
                 Assert.Equal(UpdateRunnerJobTests.SiteUrl + "/Lists/Contacts", library.Url);
-                var statistics = (ExportProcessResult.ListProcessStatisticsRow)viewer.ListItemProcessCountSet.ListProcessStatistics.Select("LibraryName = '" + library.Name + "'")[0];
+                var statistics = viewer.ListItemProcessCountSet.ListProcessStatistics.Rows.Cast<ExportProcessResult.ListProcessStatisticsRow>().Single(row => row.LibraryName == library.Name);
                 Assert.Equal(1, statistics.FilesDeleted);
                 Assert.Equal(1, statistics.TotalErrors);
             }
