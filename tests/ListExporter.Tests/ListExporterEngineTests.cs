@@ -103,6 +103,35 @@ namespace ListExporter.Tests
             Assert.Equal(System.Xml.XmlConvert.EncodeName(StandInSite.LibraryTitle), document.DocumentElement.Name);
         }
 
+        [Fact]
+        public void LibraryDocument_EarlierVersionIsWrittenToTheVersionFolder()
+        {
+            SPList library = OpenLibrary();
+            SPFile document = null;
+            foreach (SPFile file in library.Root.Files) document = file;
+            var settings = new TaskSettings();
+            settings.FileOptions.ExportPhysicalFile = true;
+            settings.FileOptions.VersionType = Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.AllVersions;
+            settings.FileOptions.VersionFolderName = "versions";
+            settings.Metadata.CreateMetadataFile = false;
+            Directory.CreateDirectory(output);
+            ListExport.ListExporter exporter = CreateExporter(settings, library);
+            exporter.PrepareOutputFolders();
+            Set(exporter, "isReady", true);
+
+            var record = new __n9571a7e38acef1757c493517.DocumentRecord(document);
+            __n9571a7e38acef1757c493517.ExportFileVersion version = Assert.Single(record.GetVersions());
+            object versionLabel = version.GetFieldValues()["_UIVersionString"];
+
+            // The list walk hands each document of the library to ExportItem (which disposes it).
+            exporter.ExportItem(output, document.Name, 1, record, Guid.Empty, "");
+
+            // Version 1.0 (the first upload) comes from the file's version history (032's SPFileVersionCollection).
+            Assert.Equal("first draft", File.ReadAllText(Path.Combine(output, "versions", "readme.txt")));
+            // The version's metadata row takes the field values of that version, rebuilt from the field history.
+            Assert.Equal("1.0", versionLabel);
+        }
+
         /// <summary>The seeded library as 032's object model reads it (through a manager past its parity check).</summary>
         private SPList OpenLibrary()
         {

@@ -16,7 +16,7 @@ namespace ListExporter.Tests
 {
     /// <summary>
     /// A SharePoint 2010 site on the stand-in server (127.0.0.1, free port, fresh store under SP_STANDIN_ROOT)
-    /// with a library holding one document and a task list with two items, one of them with a due date.
+    /// with a versioned library holding one document (an earlier version 1.0 and the current 2.0) and a task list with two items, one of them with a due date.
     /// </summary>
     public sealed class StandInSite : IDisposable
     {
@@ -68,6 +68,11 @@ namespace ListExporter.Tests
                 tasks.Fields.AddFieldAsXml("<Field Type=\"DateTime\" DisplayName=\"Due Date\" Name=\"DueDate\" />", true, AddFieldOptions.DefaultValue);
                 context.ExecuteQuery();
 
+                library.EnableVersioning = true;
+                library.Update();
+                library.RootFolder.Files.Add(new FileCreationInformation { Url = "readme.txt", Content = Encoding.UTF8.GetBytes("first draft"), Overwrite = true });
+                context.ExecuteQuery();
+                // The second upload makes the first an earlier version (1.0) of the document.
                 library.RootFolder.Files.Add(new FileCreationInformation { Url = "readme.txt", Content = Encoding.UTF8.GetBytes("seeded text"), Overwrite = true });
                 ListItem first = tasks.AddItem(new ListItemCreationInformation());
                 first["Title"] = "Prepare budget";

@@ -538,8 +538,32 @@ namespace ListExport
             public object GetCurrentItem() { return owner.drDtpZ; }
             public Pelvera.SharePoint.Remoting.SPVersion __nb51a80b70327edd44be69cbd() { return owner.drDtpZ.GetParentWeb().Version; }
 
-            /// <summary>The users and groups known for the list's web (none are read ahead here).</summary>
-            public SiteUserGroup.UserGroupDataTable GetUserGroups() { return new SiteUserGroup.UserGroupDataTable(); }
+            private SiteUserGroup.UserGroupDataTable userGroups;
+
+            /// <summary>
+            /// The users and groups of the list's site (read once): email, login name, name and principal type, the
+            /// columns the user value formatting fills its placeholders from.
+            /// </summary>
+            public SiteUserGroup.UserGroupDataTable GetUserGroups()
+            {
+                if (userGroups != null) return userGroups;
+                var table = new SiteUserGroup.UserGroupDataTable();
+                using (Microsoft.SharePoint.Client.ClientContext context = new Microsoft.SharePoint.Client.ClientContext(owner.drDtpZ.GetWebUrl()))
+                {
+                    context.Credentials = owner._credentials;
+                    Microsoft.SharePoint.Client.UserCollection users = context.Web.SiteUsers;
+                    Microsoft.SharePoint.Client.GroupCollection groups = context.Web.SiteGroups;
+                    context.Load(users);
+                    context.Load(groups);
+                    context.ExecuteQuery();
+                    foreach (Microsoft.SharePoint.Client.User user in users)
+                        table.Rows.Add(user.Email, user.LoginName, user.Title, user.PrincipalType.ToString());
+                    foreach (Microsoft.SharePoint.Client.Group group in groups)
+                        table.Rows.Add(string.Empty, group.LoginName, group.Title, group.PrincipalType.ToString());
+                }
+                userGroups = table;
+                return table;
+            }
             public string GetUserGroupError() { return string.Empty; }
         }
 
@@ -753,6 +777,7 @@ namespace ListExport
 
             public string ResolveValue(string siteUrl, FieldValueResolver resolver, string value, __n9571a7e38acef1757c493517.ExportContext list, ref string original)
             {
+                // Its one caller picks it by a hidden type name (ReadText134), so what it must resolve can't be told.
                 original = value;
                 return value;
             }

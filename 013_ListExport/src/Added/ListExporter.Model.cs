@@ -525,8 +525,11 @@ namespace ListExport
     /// <summary>The request steering the engine's view requests call on a site's request manager.</summary>
     public static class RequestManagerSteering
     {
+        // 032's request manager has no batching switch: its item collections already come in pages.
         public static void SetBatchRequests(this HttpRequestManager manager, bool batch) { }
-        public static void ScheduleRequest(this HttpRequestManager manager, RequestType requestType) { }
+
+        /// <summary>Called when the engine may not export further (stopped, not licensed): ends the collection.</summary>
+        public static void ScheduleRequest(this HttpRequestManager manager, RequestType requestType) { manager.CancelRequest(requestType); }
         public static void StopRequests(this HttpRequestManager manager, RequestType requestType) { manager.CancelRequest(requestType); }
         public static void ZYKeJ(this HttpRequestManager manager, RequestType requestType) { manager.CancelRequest(requestType); }
     }
@@ -721,6 +724,7 @@ namespace ListExport
             return bar < 0 ? null : new TermMapping(value.Substring(0, bar), value.Substring(bar + 1));
         }
 
+        /// <summary>A mapped term's value: the mapping's target (the label takes it too).</summary>
         public static string ResolveValue(this __n9571a7e38acef1757c493517.ColumnDefinition column, string target, string value, ref string label)
         {
             label = target;
@@ -786,6 +790,7 @@ namespace CryptoHelper
     {
         public static string GetColumnKey(string canonicalType)
         {
+            // The canonical types are hidden table strings (MetadataStructure), so which key any of them maps to can't be read.
             return canonicalType;
         }
     }

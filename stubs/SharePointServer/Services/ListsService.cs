@@ -326,7 +326,10 @@ namespace SharePointServer
                 string modified = Soap.IsoDate(StoreAccess.Date(values["Modified"], DateTime.UtcNow));
                 string editor = EditorText(site, values["Editor"]);
                 string value = field == "_UIVersionString" ? (string)values["_UIVersionString"] ?? "1.0"
-                    : field == "Modified" ? modified : field == "Editor" ? editor : StoreAccess.RowValue(values[field], type) ?? "";
+                    : field == "Modified" ? modified : field == "Editor" ? editor
+                    // An item that was never moderated has the status 0 (approved), as SharePoint gives it.
+                    : field == "_ModerationStatus" && values[field] == null ? "0"
+                    : StoreAccess.RowValue(values[field], type) ?? "";
                 sb.Append(Soap.Attr(field, value));
                 if (field != "Modified") sb.Append(Soap.Attr("Modified", modified));
                 if (field != "Editor") sb.Append(Soap.Attr("Editor", editor));

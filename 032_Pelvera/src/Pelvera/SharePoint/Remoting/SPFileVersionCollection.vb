@@ -359,7 +359,7 @@ Namespace Pelvera.SharePoint.Remoting
                 For Each versionResult As XmlElement In versionXmlResults.ChildNodes
                     Try
 
-                        Modified = SPUtility.GetDateObject(versionResult.Attributes.Item("Modified").Value)
+                        Modified = SPUtility.GetDateObject(versionResult.Attributes("Modified").Value)
                         ' A missing attribute makes Value fail and sends this node to the Catch.
                         strPreviousValue = CStr(IIf(versionResult.Attributes(rpcFieldName).Value IsNot DBNull.Value, versionResult.Attributes(rpcFieldName).Value, ""))
                         strValue = strPreviousValue
