@@ -1,5 +1,5 @@
-// Two forms in which the runner's partial files (TaskRunner.18, TaskRunner.19) call the error log and that the error-log
-// writer of 017 does not take: the caller itself, or the calling method, in place of the module or function name. They
+// Three forms in which the runner's partial files (TaskRunner.18, 19, 23) call the error log and that the error-log
+// writer of 017 does not take: the caller itself, the calling method or a result code in place of the module or function name. They
 // write through the writer's own (module, function, messages) form with the names of those.
 using System.Reflection;
 using Pelvera.Windows.Application.Logging;
@@ -18,6 +18,12 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         internal static bool WriteToLog(this IErrorLogWriter writer, string moduleName, MethodBase method, params object[] errorMessages)
         {
             return writer.WriteToLog(moduleName, method.Name, errorMessages);
+        }
+
+        /// <summary>A result code stands for the function (TaskRunner.23): its name is written.</summary>
+        internal static bool WriteToLog(this IErrorLogWriter writer, string moduleName, ErrorID errorID, params object[] errorMessages)
+        {
+            return writer.WriteToLog(moduleName, errorID.ToString(), errorMessages);
         }
     }
 }

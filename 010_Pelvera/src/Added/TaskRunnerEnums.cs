@@ -42,33 +42,31 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         MetaDataProperty
     }
 
-    /// <summary>The content approval status of an item.</summary>
+    /// <summary>The content approval status of an item. The first five line up with DocKIT's ContentApprovalStatusOptions
+    /// and the server service's status (TaskRunner.3 casts the option to the status); Undefined leaves the status as the
+    /// library gives it.</summary>
     public enum SPContentApprovalStatusType
     {
-        Undefined,
         Approved,
-        contApp_Pending
+        Denied,
+        Pending,
+        Draft,
+        Scheduled,
+        Undefined,
+        contApp_Pending = Pending
     }
 
-    /// <summary>How a column's value is made: a constant, a formula, another field or a file property.</summary>
-    public enum FieldDataFormat
-    {
-        dfConstant,
-        dfEvaluate,
-        dfField,
-        dfProperty
-    }
-
-    /// <summary>Positions of the default fields in an item's DefaultFields.</summary>
+    /// <summary>Positions of the default fields in an item's DefaultFields, in the order AssignDefaultFieldsValue (TaskRunner.5)
+    /// fills them.</summary>
     public enum DefaultItemFields
     {
-        CONTENTTYPE,
-        FILECREATEDDATE,
-        FILEMODIFIEDDATE,
-        FILECONTENTAPPROVALSTATUS,
-        FILECONTENTAPPROVALSTATUS_APPROVALCOMMENTS,
-        HTMLCONVERSIONCREATEDBY,
-        HTMLCONVERSIONMODIFIEDBY
+        CONTENTTYPE = 0,
+        FILECONTENTAPPROVALSTATUS = 1,
+        FILECONTENTAPPROVALSTATUS_APPROVALCOMMENTS = 2,
+        FILECREATEDDATE = 3,
+        FILEMODIFIEDDATE = 4,
+        HTMLCONVERSIONCREATEDBY = 5,
+        HTMLCONVERSIONMODIFIEDBY = 6
     }
 
     /// <summary>The date ranges of an incremental import's change filter (the migrator's runner has the same).</summary>

@@ -1050,29 +1050,25 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     {
         public const string Video = nameof(Video);
     }
-    public static partial class ErrorID
+    /// <summary>The result codes an item's activity record carries (TaskRunner.23 stores them as numbers and logs them).</summary>
+    public enum ErrorID
     {
-        public static class ChunkingFailure
-        {
-            public static string ToInt32(params object[] args) { return nameof(ToInt32); }
-        }
-        public const string EvalLimitExpired = nameof(EvalLimitExpired);
-        public const string FileImportFailure = nameof(FileImportFailure);
-        public const string FileMetadataFailure = nameof(FileMetadataFailure);
-        public const string FolderCannotUpdate = nameof(FolderCannotUpdate);
-        public const string FolderNotMoved = nameof(FolderNotMoved);
-        public const string FolderUpdateFailure = nameof(FolderUpdateFailure);
-        public static class GenericFailure
-        {
-            public static string ToInt32(params object[] args) { return nameof(ToInt32); }
-        }
-        public static class ReadFailed
-        {
-            public static string ToInt32(params object[] args) { return nameof(ToInt32); }
-        }
-        public const string SetMetadataFailed = nameof(SetMetadataFailed);
-        public const string SetMetadataSucceeded = nameof(SetMetadataSucceeded);
-        public const string UnexpectedCompletion = nameof(UnexpectedCompletion);
+        GenericFailure = 1,
+        EvalLimitExpired,
+        FileImportFailure,
+        FileMetadataFailure,
+        FolderCannotUpdate,
+        FolderNotMoved,
+        FolderUpdateFailure,
+        ChunkingFailure,
+        ReadFailed,
+        SetMetadataFailed,
+        SetMetadataSucceeded,
+        UnexpectedCompletion
+    }
+    public static class ErrorIDExtensions
+    {
+        public static int ToInt32(this ErrorID id) { return (int)id; }
     }
     public static partial class LogTypes
     {

@@ -73,7 +73,18 @@ namespace Pelvera.DocKIT
 namespace Pelvera.DocKIT.Controls
 {
     public enum AlternatevlaueType { SharePointDefault, Specified, FromMapping }
-    public enum ApproverCommentOptions { None, MetadataFileColumn, UseSpecifiedValue }
+    public enum ApproverCommentOptions
+    {
+        None,
+        MetadataFileColumn,
+        UseSpecifiedValue,
+        // Comments from the file's custom or summary document properties, from a function, or the specified text as it
+        // stands without its tags filled in (the importer's runner, 010 TaskRunner.3, ReviewApprovalSettings).
+        FromCustomProperty,
+        FromSummaryProperty,
+        UseFunction,
+        UsePlainText
+    }
     public enum CheckInCommentOptions
     {
         Default,
@@ -96,7 +107,12 @@ namespace Pelvera.DocKIT.Controls
         MetadataFileColumn,
         FromCustomProperty,
         DoNotUpdate,
-        DoNothing
+        DoNothing,
+        // A status from the file's summary document properties, from a function, or the specified text (the importer's
+        // runner, 010 TaskRunner.3, ReviewApprovalSettings).
+        FromSummaryProperty,
+        UseFunction,
+        UseSpecifiedValue
     }
     /// <summary>
     /// Options for choosing a content type for each item.
@@ -107,7 +123,10 @@ namespace Pelvera.DocKIT.Controls
         UseDefault,
         Specified,
         FromMetadata,
-        Usefunction        
+        Usefunction,
+        // A name from the file's (folder's) custom or summary document properties (the importer's runner, 010 TaskRunner.12, 13).
+        FromCustomProperty,
+        FromSummaryProperty
     }
 
     /// <summary>

@@ -23,11 +23,201 @@ namespace Pelvera.SharePoint.Lists
             TaskLibraryId = taskLibraryId;
         }
 
+        /// <summary>The web the library was found in (TargetWeb.RetrieveListReference and its kin).</summary>
+        public TargetWeb Web { get; internal set; }
+
+        // The web under the names the runner's versions ask for it (TaskRunner.2-4, 13, 28: site, owner, provider …).
+        public TargetWeb GetWeb() { return Web; }
+        public TargetWeb GetParentWeb() { return Web; }
+        public TargetWeb GetSite() { return Web; }
+        public TargetWeb GetOwnerSiteOrWeb() { return Web; }
+        public TargetWeb GetSiteDetails() { return Web; }
+        public TargetWeb Provider => Web;
+
+        public string GetWebUrl()
+        {
+            return Web.TargetWebURL;
+        }
+
+        /// <summary>The web under the name TaskRunner.15 reads its URL by.</summary>
+        public TargetWeb ParentList => Web;
+
+        /// <summary>The server-relative URL of the library's web ("/" for a root web).</summary>
+        public string DirPath => _list.ParentWeb.ServerRelativeUrl;
+
+        internal string WebServerRelativeUrl => _list.ParentWeb.ServerRelativeUrl.TrimEnd('/');
+
+        /// <summary>Whether the library's items are read afresh rather than from the run's caches (the drop-off library).</summary>
+        public bool IsCacheBypassed { get; private set; }
+
+        public void ByPassCache(bool bypass)
+        {
+            IsCacheBypassed = bypass;
+        }
+
+        /// <summary>The library's root folder.</summary>
+        public RemoteFolder RootFolder => new RemoteFolder(this, ServerRelativeUrl);
+
+        /// <summary>The folder at a path relative to the library's web ("Docs/F1"); it need not exist yet.</summary>
+        public RemoteFolder TargetFolderLocation(string siteRelativePath)
+        {
+            return new RemoteFolder(this, WebServerRelativeUrl + "/" + siteRelativePath.Trim('/'));
+        }
+
+        /// <summary>The folder named <paramref name="folderName"/> at <paramref name="relativeUrl"/> (relative to the web):
+        /// the folder steps (FolderProcess) create it when it is missing.</summary>
+        public RemoteFolder GetOrCreateFolder(string folderName, string relativeUrl, bool checkExistence)
+        {
+            RemoteFolder folder = TargetFolderLocation(relativeUrl);
+            if (checkExistence)
+                folder.ResetStatus();
+            return folder;
+        }
+
+        public RemoteFolder Createfolder(string folderName, string relativeUrl, bool checkExistence)
+        {
+            return GetOrCreateFolder(folderName, relativeUrl, checkExistence);
+        }
+
+        /// <summary>The key the run's library caches are kept under (TaskRunner.15 adds them by ServerRelativeUrl,
+        /// TaskRunner.Main reads them by Url).</summary>
+        public string Url => ServerRelativeUrl;
+
+        public bool EnableVersioning => _list.EnableVersioning;
+
+        public bool EnableMinorVersions => _list.EnableMinorVersions;
+
+        public bool ForceCheckout => _list.ForceCheckout;
+
+        /// <summary>The library's web (TaskRunner.Main: Site).</summary>
+        public TargetWeb Site => Web;
+
+        public Pelvera.SharePoint.Remoting.RequestManagement.SPRequestManager GetRequestManager()
+        {
+            return Web.RequestManager;
+        }
+
+        // The library under the call forms TaskRunner.23 uses (DestinationList).
+        public string GetPath() { return GetUrl(); }
+        public bool IsVersioningEnabled() { return _list.EnableVersioning; }
+        public string DestinationLocation => GetUrl();
+        public Pelvera.SharePoint.Remoting.RequestManagement.SPRequestManager RequestManager => Web.RequestManager;
+
+        /// <summary>The library's root folder as a URL relative to the web ("Docs").</summary>
+        public string GetRootFolder()
+        {
+            return SiteRelativeUrl;
+        }
+
+        /// <summary>The library's fields (TaskRunner.28 names them so).</summary>
+        public ReadOnlyCollection<ListField> GetFields()
+        {
+            return Fields;
+        }
+
+        /// <summary>A file of the library by its URL relative to the web; it need not exist yet.</summary>
+        public RemoteFile GetFile(string relativeUrl)
+        {
+            return new RemoteFile(this, WebServerRelativeUrl + "/" + relativeUrl.Trim('/'));
+        }
+
+        /// <summary>A folder of the library by its URL relative to the web; it need not exist yet.</summary>
+        public RemoteFolder GetFolder(string relativeUrl)
+        {
+            return TargetFolderLocation(relativeUrl);
+        }
+
+        public bool CanMaintainMinorVersions()
+        {
+            return _list.EnableMinorVersions;
+        }
+
+        /// <summary>Whether files are kept checked out until they are checked in (the library forces check-out).</summary>
+        public bool CanMaintainFileCheckOutVersion()
+        {
+            return _list.ForceCheckout;
+        }
+
+        /// <summary>The library's content types, read once.</summary>
+        private SP.ContentTypeCollection ContentTypes
+        {
+            get
+            {
+                if (!_contentTypesLoaded)
+                {
+                    _list.Context.Load(_list.ContentTypes);
+                    _list.Context.ExecuteQuery();
+                    _contentTypesLoaded = true;
+                }
+                return _list.ContentTypes;
+            }
+        }
+
+        private bool _contentTypesLoaded;
+
+        /// <summary>The library's content type with the given name or id, or null.</summary>
+        public SP.ContentType GetContentType(string nameOrId)
+        {
+            foreach (SP.ContentType contentType in ContentTypes)
+            {
+                if (string.Equals(contentType.Name, nameOrId, StringComparison.OrdinalIgnoreCase)
+                    || string.Equals(contentType.StringId, nameOrId, StringComparison.OrdinalIgnoreCase))
+                    return contentType;
+            }
+            return null;
+        }
+
+        public int ContentTypeCount => ContentTypes.Count;
+
+        public int GetContentTypeCount()
+        {
+            return ContentTypeCount;
+        }
+
+        /// <summary>The library's default content type (its first), or null.</summary>
+        public SP.ContentType DefaultContentType => ContentTypes.Count > 0 ? ContentTypes[0] : null;
+
+        public SP.ContentType GetDefaultContentType()
+        {
+            return DefaultContentType;
+        }
+
+        private const string DocumentSetContentTypeId = "0x0120D520";
+
+        /// <summary>Whether the library holds the Document Set content type (its folders can be document sets).</summary>
+        public bool IsOfficeDocumentSetLibrary()
+        {
+            foreach (SP.ContentType contentType in ContentTypes)
+            {
+                if (contentType.StringId != null && contentType.StringId.StartsWith(DocumentSetContentTypeId, StringComparison.OrdinalIgnoreCase))
+                    return true;
+            }
+            return false;
+        }
+
+        /// <summary>Whether document sets can be created in the library and their versions captured (a Document Set
+        /// library on SharePoint 2010 or later).</summary>
+        public bool CanCreateDocumentSetLibrary()
+        {
+            return IsOfficeDocumentSetLibrary() && Web.GetMajorVersionNumber() >= 14;
+        }
+
+        /// <summary>The library's client context.</summary>
+        internal SP.ClientContext ClientContext => (SP.ClientContext)_list.Context;
+
+        /// <summary>The library's web under the name TaskRunner.6 asks for its server version, connection and users by.</summary>
+        public TargetWeb Ctx => Web;
+
         /// <summary>The name under which the task's library activities (columns read, content types read) are recorded.</summary>
         public string TaskLibraryId { get; }
 
         /// <summary>The library's title.</summary>
         public string Name => _list.Title;
+
+        public Guid Id => _list.Id;
+
+        /// <summary>The library in SharePoint's client library.</summary>
+        public SP.List ClientList => _list;
 
         public Guid GetID()
         {
@@ -93,7 +283,7 @@ namespace Pelvera.SharePoint.Lists
                     _list.Context.Load(_list.Fields);
                     _list.Context.ExecuteQuery();
                     foreach (SP.Field spField in _list.Fields)
-                        fields.Add(new ListField(spField));
+                        fields.Add(new ListField(spField, this));
                     _fields = fields.AsReadOnly();
                 }
                 return _fields;
@@ -102,13 +292,15 @@ namespace Pelvera.SharePoint.Lists
     }
 
     /// <summary>A field of a target library.</summary>
-    public class ListField
+    public partial class ListField
     {
         private readonly SP.Field _field;
+        private readonly List _parentList;
 
-        public ListField(SP.Field field)
+        public ListField(SP.Field field, List parentList = null)
         {
             _field = field;
+            _parentList = parentList;
         }
 
         /// <summary>The field's name in the library (its internal name, spaces as _x0020_).</summary>

@@ -640,6 +640,13 @@ Namespace Pelvera.SharePoint.Remoting
             End Get
         End Property
 
+        ''' <summary>The family under the name the importer's runner (010 TaskRunner.Main) reads it.</summary>
+        Public ReadOnly Property ProductVersion() As SPVersionFamily
+            Get
+                Return Family
+            End Get
+        End Property
+
         Public ReadOnly Property MajorComponent() As Integer
             Get
                 Return ___major

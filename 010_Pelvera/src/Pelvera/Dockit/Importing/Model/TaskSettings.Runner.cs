@@ -55,6 +55,21 @@ namespace Pelvera.Dockit.Importing.Model
 
         public string ContentSheetName { get; set; } = string.Empty;
 
+        /// <summary>The content workbook as a run opens it when it is an Excel file (TaskRunner.16, 19).</summary>
+        public Pelvera.Windows.Application.Data.OpenXmlManager Manager { get; set; }
+
+        /// <summary>The content file as a run opens it when it is text (TaskRunner.16 opens both and closes them at the end).</summary>
+        public System.IO.Stream Stream { get; set; }
+
+        public System.IO.StreamReader Reader { get; set; }
+
+        /// <summary>Checks the content file (and its sheet) that the run reads its items from.</summary>
+        public bool IsValidContentTable()
+        {
+            long recordCount;
+            return IsValidMetadataTable(ContentFileName, ContentSheetName, out recordCount);
+        }
+
         public string TaskSettingReimportActivityFile
         {
             get { return ReimportActivityFileName; }

@@ -96,7 +96,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         {
 
                             //If the target directory for move does not end with a slash. Append a backslash.
-                            destinationPath = _taskSettings.SourceMoveItem.TargetLocation.Trim().EndsWith(IO.SeparatorChar) ? _taskSettings.SourceMoveItem.TargetLocation.Trim() : _taskSettings.SourceMoveItem.TargetLocation.Trim() + IO.SeparatorChar;
+                            destinationPath = _taskSettings.SourceMoveItem.TargetLocation.Trim().EndsWith(IO.Path.SeparatorChar) ? _taskSettings.SourceMoveItem.TargetLocation.Trim() : _taskSettings.SourceMoveItem.TargetLocation.Trim() + IO.Path.SeparatorChar;
 
 
                             try
@@ -108,7 +108,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 if (_taskSettings.SourceMoveItem.CreateTimeStampFolder)
                                 {
                                     //add time stamp 
-                                    destinationPath = destinationPath + DateTime.Now.ToString(folderFormat) + IO.SeparatorChar;
+                                    destinationPath = destinationPath + DateTime.Now.ToString(folderFormat) + IO.Path.SeparatorChar;
 
                                     //Create a time stamp folder.
                                     if (!System.IO.Directory.Exists(destinationPath))
@@ -172,7 +172,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                                 try
                                                 {
                                                     //remove the last backslash if available.
-                                                    sourcePath = sourcePath.Trim().EndsWith(IO.SeparatorChar) ? sourcePath.Trim().TrimEnd('\\') : sourcePath.Trim();
+                                                    sourcePath = sourcePath.Trim().EndsWith(IO.Path.SeparatorChar) ? sourcePath.Trim().TrimEnd('\\') : sourcePath.Trim();
 
                                                     //Get the last folder
                                                     folderName = sourcePath.Substring(sourcePath.LastIndexOf('\\') + 1);
@@ -710,7 +710,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 if (!string.IsNullOrEmpty(parentDirectory))
                                 {
                                     //Container is the new location of the folder
-                                    string container = destinationPath.Substring(0, destinationPath.LastIndexOf('\\')) + IO.SeparatorChar + this.InvalidatefolderName(IO.Directory.GetDirectoryName(parentDirectory.TrimEnd('\\')));
+                                    string container = destinationPath.Substring(0, destinationPath.LastIndexOf('\\')) + IO.Path.SeparatorChar + this.InvalidatefolderName(IO.Directory.GetDirectoryName(parentDirectory.TrimEnd('\\')));
 
                                     if (!IO.Directory.Exists(container))
                                     {
@@ -720,7 +720,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                                     // This keeps the file name from destinationPath and puts it
                                     // under the container folder.
-                                    tempDestinationPath = container + IO.SeparatorChar + destinationPath.Substring(destinationPath.LastIndexOf('\\') + 1);
+                                    tempDestinationPath = container + IO.Path.SeparatorChar + destinationPath.Substring(destinationPath.LastIndexOf('\\') + 1);
                                 }
                             }
 

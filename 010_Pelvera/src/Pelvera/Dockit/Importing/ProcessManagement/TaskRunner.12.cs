@@ -763,7 +763,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         #region Static Text
 
-                        case MetadataNameOptions.StaticText:
+                        case NameOptions.Specified:
                             lstringResult = _mappingSettings.MetadataSettings.FileName + lextension.TrimEnd();
 
                             if (string.IsNullOrEmpty(_mappingSettings.MetadataSettings.FileName))
@@ -784,8 +784,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                         #region System Properties
 
-                        case MetadataNameOptions.SystemProperty:
-                        case MetadataNameOptions.MetadataIndividualProperty:
+                        case NameOptions.FromCustomProperty:
+                        case NameOptions.FromSummaryProperty:
                             if (!string.IsNullOrEmpty(_mappingSettings.MetadataSettings.FileName))
                             {
                                 lstringResult = FetchFileProperties(_mappingSettings.MetadataSettings.FileName, lFileSystemFileName, out lstrActions);
@@ -805,7 +805,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                         #region Metadata (Column Name)
 
-                        case MetadataNameOptions.Metadata:
+                        case NameOptions.FromMetadata:
                             // Metadata keys are looked up in lower case, so the dictionary must be
                             // keyed that way; if the value is missing or blank, the original file
                             // name is kept.
@@ -819,7 +819,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                         #region Metadata Template
 
-                        case MetadataNameOptions.MetadataTemplate:
+                        case NameOptions.Usefunction:
                             // The template result is assumed to carry its own extension, because
                             // any text after its last dot is removed below and replaced with the
                             // original extension.
@@ -836,7 +836,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                         #region Same Folder Structure
 
-                        case MetadataNameOptions.SameFolderStructure:
+                        case NameOptions.UseDefault:
                             lstringResult = _mappingSettings.MetadataSettings.FileName + lextension.TrimEnd();
 
                             if (string.IsNullOrEmpty(_mappingSettings.MetadataSettings.FileName))

@@ -82,9 +82,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         // The fallback order is the configured FolderName, then
                         // AlternateFolderName, then the source folder name. Only the last step is
-                        // logged as a renaming rule failure. CalculatedColumn below follows the
+                        // logged as a renaming rule failure. UseDefault below follows the
                         // same order.
-                        case MetadataNameOptions.Value:
+                        case NameOptions.Specified:
                             folderMetadataName = _mappingSettings.MetadataSettings.FolderName;
                             if (String.IsNullOrEmpty(_mappingSettings.MetadataSettings.FolderName))
                             {
@@ -101,8 +101,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 }
                             }
                             break;
-                        case MetadataNameOptions.File:
-                        case MetadataNameOptions.FolderPropertiesFile:
+                        case NameOptions.FromCustomProperty:
+                        case NameOptions.FromSummaryProperty:
                             if (!String.IsNullOrEmpty(_mappingSettings.MetadataSettings.FolderName))
                             {
                                 // The name is read from a properties file at the folder path. An
@@ -124,7 +124,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                             break;
 
-                        case MetadataNameOptions.Files:
+                        case NameOptions.FromMetadata:
                             // Metadata keys are looked up in lower case, so the dictionary is
                             // expected to hold lower-case keys. A missing key or an empty value
                             // keeps the previous name and is not logged.
@@ -138,7 +138,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                             break;
 
-                        case MetadataNameOptions.XMLStructure:
+                        case NameOptions.Usefunction:
                             // The name is evaluated against the folder's metadata. An empty result
                             // falls back to the source folder name.
                             folderMetadataName = Evaluate(_mappingSettings.MetadataSettings.FolderName, metadataCopy, uploadingFolderPathCopy, out renamingRuleRetrievedFolderName);
@@ -153,7 +153,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             }
                             break;
 
-                        case MetadataNameOptions.CalculatedColumn:
+                        case NameOptions.UseDefault:
 
                             
                             folderMetadataName = _mappingSettings.MetadataSettings.FolderName;
@@ -461,7 +461,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         if (_taskSettings.IncrementalMigrationDetails.SinceLastUpdate)
                         {
                             DateTime lastUpdateTime;
-                            if (spFileUpload.Exists())
+                            if (spFileUpload.Exists)
                             {
                                 if (!DateTime.TryParse(spFileUpload.GetLastUpdateTime().ToString(), CultureInfo.CurrentCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out lastUpdateTime))
                                 {
@@ -815,7 +815,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     // file already exists at the destination.
                     if (_fileOption == ExistingFileSettingsOptions.Skip
                         && !_taskSettings.IncrementalMigrationDetails.PerformIncrementalMigration
-                        && spFileUpload.Exists())
+                        && spFileUpload.Exists)
                     {
 
                         #region Logic to check whether file is ignored.

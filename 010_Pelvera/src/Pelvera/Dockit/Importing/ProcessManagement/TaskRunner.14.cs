@@ -41,11 +41,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// true. If an exception escapes, the value of canAllowImport at that moment is returned,
         /// which is false unless a branch had already set it.
         /// </summary>
-        private bool CanAllowPrepareMetadata(XPlica.Exporting.SOM.SPLibrary folderItem, string sourceFolderPath, string sourcePath,
+        private bool CanAllowPrepareMetadata(RemoteFolder folderItem, string sourceFolderPath, string sourcePath,
             int entryIndex, bool isElligibleForImport, bool IsSourceEntry, bool isGivenLevel)
         {
             bool canAllowImport = false;
-            XPlica.Exporting.SOM.SPLibrary spLibrary = null;
+            RemoteFolder spLibrary = null;
             bool canProceedWithEscapeChars = false;
             DataRow metadatarulRow = null;
             ActivityLogData activityLogData = new ActivityLogData();

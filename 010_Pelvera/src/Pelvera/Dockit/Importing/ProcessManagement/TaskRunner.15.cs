@@ -169,7 +169,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 // A failure here is logged and leaves _x64updater null. Later
                                 // steps check for null, so the drop-off library lookup is then
                                 // skipped.
-                                _x64updater = new SPMetadataRemoteUpdater(_web.TargetWebURL, "", migratorRequestManager, _web.LcidOfWeb);
+                                _x64updater = new SPMetadataRemoteUpdater(_web.TargetWebURL, "", migratorRequestManager, _web.GetServer());
                             }
                             catch (Exception ex)
                             {
@@ -485,7 +485,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             // Callers should check the return value first.
             sourceItem.ParentFolder = parentfolder;
             sourceItem.RelativePath = createdFolderRelativePath;
-            if (_taskSettings.Site.Provider == StsProvider.SAML)
+            if (_taskSettings.Site.Provider == StsProvider.Saml)
             {
                 // For SAML sign-in the user name is read from the current connection after every
                 // call.

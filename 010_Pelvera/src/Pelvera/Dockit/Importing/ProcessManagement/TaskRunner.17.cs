@@ -760,7 +760,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                                     // task's folder content type decides. A document set
                                                     // type sends children to the parent path instead of
                                                     // into the set.
-                                                    if (!_folderCType.StringValue.StartsWith(CE.SPContentTypeId_DocumentSet, StringComparison.InvariantCultureIgnoreCase))
+                                                    if (!_folderCType.StringId.StartsWith(CE.SPContentTypeId_DocumentSet, StringComparison.InvariantCultureIgnoreCase))
                                                     {
                                                         parentPath = tFolder.RelativeUrl;
                                                     }
@@ -846,7 +846,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 // When the task's folder content type is a document set, its
                                 // version is captured after all children are imported, so the
                                 // capture includes them.
-                                if (_folderCType != null && _folderCType.StringValue.StartsWith(CE.SPContentTypeId_DocumentSet, StringComparison.InvariantCultureIgnoreCase))
+                                if (_folderCType != null && _folderCType.StringId.StartsWith(CE.SPContentTypeId_DocumentSet, StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     if (tFolder.DocSet.CanbeCaptured || tFolder.DocSet.IsDocumentSetImportDocument)
                                     {

@@ -7,6 +7,8 @@ using Pelvera.DMS;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.Windows.Application.Logging;
 
+using Field = Pelvera.SharePoint.Lists.ListField;
+using RemoteObject = Pelvera.SharePoint.Lists.RemoteItem;
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
     public partial class TaskRunner : TaskRunnerBase, IMoveFile, ITaskRunner, ICheckSumUpdater
@@ -67,16 +69,16 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 object spRemoteObject = remoteObject;
                 // The exact runtime type is compared, so subclasses of FileDetails or
-                // FolderDetails match neither branch.
+                // RemoteFolder match neither branch.
                 if (typeof(FileDetails).Equals(spRemoteObject.GetType()))
                 {
                     var itemRemoteObject = spRemoteObject as FileDetails;
                     url = itemRemoteObject.GetUrl();
                     itemRemoteObject.SetFieldValue(internalName, compiledValue);
                 }
-                else if (typeof(FolderDetails).Equals(spRemoteObject.GetType()))
+                else if (typeof(RemoteFolder).Equals(spRemoteObject.GetType()))
                 {
-                    var folderRemoteObject = spRemoteObject as FolderDetails;
+                    var folderRemoteObject = spRemoteObject as RemoteFolder;
                     url = folderRemoteObject.GetUrl();
                     folderRemoteObject.SetFieldValue(internalName, compiledValue);
                 }
@@ -247,7 +249,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                                 {
                                                     if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
                                                     {
-                                                        var terms = _x64updater.GetTermsByLabel(tempField.GetParentList().GetWebUrl(), tempField.GetTermSetId(), assignValueTemp, resultCollectionSize);
+                                                        var terms = _x64updater.GetTermsByLabel(tempField.GetParentList().GetID(), tempField.GetInternalName(), assignValueTemp, resultCollectionSize);
                                                         Pelvera.XPlica.Exporting.XPlicaListManagement14.TermDetails selectedTerm1 = null;
                                                         if (terms != null && terms.Length > 0)
                                                         {
@@ -453,7 +455,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             parentPath = custTerm.Substring(0, lastInd).Trim();
                         }
                     }
-                    var terms = _x64updater.GetTermsByLabel(field.GetParentList().GetWebUrl(), field.GetTermSetId(), customTermName, maxResultCollectionSize);
+                    var terms = _x64updater.GetTermsByLabel(field.GetParentList().GetID(), field.GetInternalName(), customTermName, maxResultCollectionSize);
                     if (terms != null && terms.Length > 0)
                     {
                         if (containPath)

@@ -270,7 +270,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         // Each field is read in its own try block, so one failing read is logged
                         // and the rest are still loaded.
-                        _productglobalSettings = ProductGlobalSettings.CreateInstance();
+                        _productglobalSettings = ProductGlobalSettings.Load();
                     }
                     catch (Exception ex)
                     {
@@ -352,7 +352,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         _taskSettings.MappingMetadata.ColumnMappingOptions = ColumnMappingOptions.UseMappingTemplate; /* Note : By Phase 8 Release Always use mapping option MUST be "Use Mapping Template". Reason : To initialise Column Mapping in Mapping Settings (used in TaskSettings) */
                         // _mappingSettings must exist before its metadata and column mapping are
                         // assigned, because metadata mapping uses it later.
-                        _mappingSettings = MappingSettings.CreateInstance(string.Empty, false); //--Initilise _mappingSettings is must as this is used in 'Metadata Mapping'
+                        _mappingSettings = MappingSettings.LoadTemplate(string.Empty); //--Initilise _mappingSettings is must as this is used in 'Metadata Mapping'
                         _mappingSettings.MetadataSettings = _taskSettings.GetTaskMetadataSettings(); ;
                         _mappingSettings.ColumnMapping = _taskSettings.GetTaskColumnMappingSettings();
                         _dateFormat = _taskSettings.MappingMetadata.DateFormat;
@@ -364,10 +364,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         if (_taskSettings.PermissionsMappingOptions != null)
                         {
-                            // The three CreateInstance calls differ only in their flags. These
+                            // The three Load calls differ only in their flags. These
                             // select domain, user or role-assignment data, and each reads the list
                             // that matches its flag.
-                            PermissionsMappingSettings _placeHolder = PermissionsMappingSettings.CreateInstance(_taskSettings.PermissionsMappingOptions.DomainTemplateName, false, true, false);
+                            PermissionsMappingSettings _placeHolder = PermissionsMappingSettings.Load(_taskSettings.PermissionsMappingOptions.DomainTemplateName, false, true);
                             if (_placeHolder != null && _placeHolder.PermissionsMapping != null)
                                 _doaminMappingValues = _placeHolder.PermissionsMapping.DomainsList;
                         }
@@ -380,7 +380,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         if (_taskSettings.PermissionsMappingOptions != null)
                         {
-                            PermissionsMappingSettings _placeHolder = PermissionsMappingSettings.CreateInstance(_taskSettings.PermissionsMappingOptions.UserTemplateName, true, false, false);
+                            PermissionsMappingSettings _placeHolder = PermissionsMappingSettings.Load(_taskSettings.PermissionsMappingOptions.UserTemplateName, true, false);
                             if (_placeHolder != null && _placeHolder.PermissionsMapping != null)
                                 _userMappingValues = _placeHolder.PermissionsMapping.UsersList;
                         }
@@ -393,7 +393,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         if (_taskSettings.PermissionsMappingOptions != null)
                         {
-                            PermissionsMappingSettings _placeHolder = PermissionsMappingSettings.CreateInstance(_taskSettings.PermissionsMappingOptions.PermissionsTemplateName, false, false, false);
+                            PermissionsMappingSettings _placeHolder = PermissionsMappingSettings.Load(_taskSettings.PermissionsMappingOptions.PermissionsTemplateName, false, false);
                             if (_placeHolder != null && _placeHolder.PermissionsMapping != null)
                             {
                                 _permissionMappingValues = _placeHolder.PermissionsMapping.PermissionsList;

@@ -15,6 +15,7 @@ using Pelvera.Windows.FileSystem;
 using Pelvera.Windows.Application.Scheduling;
 using Pelvera.Windows.Application.Usage;
 
+using Pelvera.SharePoint.Remoting;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.DMS;
 using Pelvera.DMS.Controls;
@@ -82,7 +83,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     // A new name is only searched for when folder overwrite is off and a file
                     // already sits at the destination. Otherwise the original ClientFile is kept
                     // and the upload goes to the same path.
-                    if (!_isFolderOverWrite && myClientFile.Exists())
+                    if (!_isFolderOverWrite && myClientFile.Exists)
                     {
                         string myActualName = myFileName;
                         int counter = 0;
@@ -126,7 +127,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             // this loop bounds the number of passes.
                             myClientFile = myStrategies.GetNewEntry(myFileName, myName, true);
                         }
-                        while (myClientFile.Exists());
+                        while (myClientFile.Exists);
                     }
                 }
 
@@ -160,7 +161,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         // Here result starts true only when the file is not yet present at the
                         // destination. It is then combined with the outcome of PersistSystemUser.
-                        bool result = !myClientFile.Exists();
+                        bool result = !myClientFile.Exists;
                         // The metadata schema file is never checked out or given system users. For
                         // it, result is forced to false.
                         if (checkout && (!myClientFile.GetUrl().EndsWith(ApplicationConstants.MetadataSchema, StringComparison.InvariantCultureIgnoreCase)))
@@ -385,7 +386,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 // its own folder.
                 metaData = RetrieveMetadataValues(myDestinationPath, myDestinationPath, myItem.EntryIndex, true);
                 myExistingFile = myDestinationList.GetFile(destSiteRelativeUrl);
-                if (!myExistingFile.Exists())
+                if (!myExistingFile.Exists)
                 {
                     try
                     {
@@ -597,10 +598,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         // It also happens if the version family value is at most 1 and version
                         // suppression is required. A file that is already checked out is never
                         // checked out a second time.
-                        if ((myList.IsVersioningEnabled() && (!remFile.IsCheckedOut())) ||
-                            (!String.IsNullOrEmpty(versionTag) && (!remFile.IsCheckedOut())))
+                        if ((myList.IsVersioningEnabled() && (!remFile.IsCheckedOut)) ||
+                            (!String.IsNullOrEmpty(versionTag) && (!remFile.IsCheckedOut)))
                             CheckOut(remFile);
-                        if ((int)myList.RequestManager.GetVersionFamily() <= 1 && _versionSuppressRequired && (!remFile.IsCheckedOut()))
+                        if ((int)myList.RequestManager.GetVersionFamily() <= 1 && _versionSuppressRequired && (!remFile.IsCheckedOut))
                             CheckOut(remFile);
                     }
                     catch (Exception ex)
@@ -615,7 +616,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         remFile.SetProcessMetadata(!_versionSuppressRequired, versionTag);
                         item.remoteObject.ResetStatus();
-                        if (remFile.IsCheckedOut())
+                        if (remFile.IsCheckedOut)
                         {
                             if (_versionSuppressRequired)
                             {
@@ -649,13 +650,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     try
                     {
                         item.remoteObject.ResetStatus();
-                        if (_versionSuppressRequired && remFile.IsCheckedOut())
+                        if (_versionSuppressRequired && remFile.IsCheckedOut)
                         {
                             checkInResult = OverwriteCheckIn(remFile, versionTag);
                             if (checkInResult != String.Empty)
                                 checkInResult = CheckIn(remFile, versionTag);
                         }
-                        else if (remFile.IsCheckedOut())
+                        else if (remFile.IsCheckedOut)
                         {
                             checkInResult = CheckIn(remFile, versionTag);
                         }
@@ -686,7 +687,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     remFolder = myItem.remoteObject as ClientFolder;
                     myList = remFolder.GetStrategies();
                     myLog = MessageConstants.UPDATING;
-                    if (!remFolder.Exists())
+                    if (!remFolder.Exists)
                     {
                         myActivityLog.Result = (int)(ErrorID.FolderNotMoved);
                         myActivityLog.Remarks = MessageConstants.FOLDER_NOT_EXIST_IN_SITE;

@@ -1,7 +1,7 @@
 using Microsoft.SharePoint.Client;
 using System;
 using System.Collections.Generic;
-using RemoteObject = Pelvera.Dockit.RemoteObject;
+using RemoteObject = Pelvera.SharePoint.Lists.RemoteItem;
 
 using Pelvera.DMS;
 using Pelvera.SharePoint.Remoting;

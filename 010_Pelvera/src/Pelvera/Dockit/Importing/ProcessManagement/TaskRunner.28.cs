@@ -23,6 +23,8 @@ using Pelvera.XPlica.Exporting.SOM;
 using static Pelvera.Dockit.Importing.Model.FileOptions;
 using static Pelvera.Dockit.Importing.Model.FolderOptions;
 
+using Field = Pelvera.SharePoint.Lists.ListField;
+using RemoteObject = Pelvera.SharePoint.Lists.RemoteItem;
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
     /// <summary>

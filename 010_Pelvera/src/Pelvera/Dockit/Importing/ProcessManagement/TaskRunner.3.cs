@@ -202,7 +202,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// Mirrors AssignCreatedBy for the modified-by field. The list comes from fileDetails.List,
         /// so a null fileDetails is caught by the handler and the GeneralError ID is returned.
         /// </summary>
-        private TaxonomyFieldValue AssignModifiedBy(Dictionary<string, object> metadata, ListItemDetails fileDetails, string absoluteSourcePath)
+        private TaxonomyFieldValue AssignModifiedBy(Dictionary<string, object> metadata, RemoteFile fileDetails, string absoluteSourcePath)
         {
             bool throwValueToAlternate = false;
             string propertyValue = string.Empty;
@@ -217,7 +217,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 taxonomyField = new TaxonomyFieldValue();
                 metadataDetails = metadata;
-                ListItemDetails ofileDetails = fileDetails;
+                RemoteFile ofileDetails = fileDetails;
                 absPath = absoluteSourcePath;
                 olist = ofileDetails.List;
                 taxonomyField.Name = ValueConstants.SP_MODIFIEDBY;
@@ -407,13 +407,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// Picks the content type for a folder. Value is the ListContentType object, or null when
         /// nothing applies. An error message goes only into the PartialError or Error properties.
         /// </summary>
-        private TaxonomyFieldValue AssignFolderContentType(Dictionary<string, object> metadata, ListDetails olist, FolderDetails folderDetails, ContentTypeDetails contentTypeDetails, ContentTypeDetails contentTypeIDDetails, string absoluteSourcePath)
+        private TaxonomyFieldValue AssignFolderContentType(Dictionary<string, object> metadata, ListDetails olist, RemoteFolder folderDetails, ContentTypeDetails contentTypeDetails, ContentTypeDetails contentTypeIDDetails, string absoluteSourcePath)
         {
             string propertyValue = string.Empty;
             bool throwValueToAlternate = false;
             TaxonomyFieldValue taxonomyField = null;
             ListDetails olist1 = null;
-            FolderDetails ofolderDetails = null;
+            RemoteFolder ofolderDetails = null;
             ListContentType contentType = null;
             Dictionary<string, object> metadataDetails = null;
             ContentTypeDetails ocontentTypeDetails = null;
@@ -434,7 +434,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 {
                     switch (_taskSettings.FolderContentType.SourceType)
                     {
-                        case FieldDataFormat.dfProperty:
+                        case "File Property":
                             // Property reads are blocked for both XPlica import and XPlica export
                             // tasks here. The other Assign methods block only import.
                             if (_taskType != ValueConstants.XPLICA_IMPORT &&
@@ -448,7 +448,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             else
                             { propertyValue = ValueConstants.SP_FILECONTENTTYPE_ERROR; }
                             break;
-                        case FieldDataFormat.dfField:
+                        case "Metadata Mapping":
                             if (metadataDetails != null && metadataDetails.Count > 0)
                             {
                                 if (metadataDetails.ContainsKey(_taskSettings.FolderContentType.Source.ToLower()))
@@ -457,7 +457,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 { propertyValue = ValueConstants.SP_COLUMN_NOTFOUND + _taskSettings.FolderContentType.Source + ValueConstants.SP_NOT_AVAILABLE_IN_FILE; }
                             }
                             break;
-                        case FieldDataFormat.dfEvaluate:
+                        case "Extraction":
                             string evaluatedValue = Evaluate(_taskSettings.FolderContentType.Source, metadataDetails, absoluteSourcePath1, out propertyValue).ToString();
                             // The evaluation error is prefixed with the field name, then
                             // overwritten by the SetContentType result on the next statement. So
@@ -466,7 +466,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             { propertyValue = ValueConstants.SP_CTYPE_ERROR_WHILE + taxonomyField.Name + ValueConstants.SP_RETRIEVING_COLUMN_VALUE + propertyValue; }
                             propertyValue = SetContentType(ofolderDetails, evaluatedValue, ocontentTypeDetails, ocontentTypeIDDetails, ref contentType);
                             break;
-                        case FieldDataFormat.dfConstant:
+                        case "Static Value":
                             propertyValue = SetContentType(ofolderDetails, _taskSettings.FolderContentType.Source, ocontentTypeDetails, ocontentTypeIDDetails, ref contentType);
                             break;
                     }
@@ -488,8 +488,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     contentType = olist1.DefaultContentType;
                     if ((object)contentType != null)
                     {
-                        if (contentType.CTypeName.StartsWith(ValueConstants.SP_PUBLISHINGWORKFLOW))
-                        { propertyValue = SetContentType(ofolderDetails, contentType.CTypeID, ocontentTypeDetails, ocontentTypeIDDetails, ref contentType); }
+                        if (contentType.Name.StartsWith(ValueConstants.SP_PUBLISHINGWORKFLOW))
+                        { propertyValue = SetContentType(ofolderDetails, contentType.StringId, ocontentTypeDetails, ocontentTypeIDDetails, ref contentType); }
                         else
                         { contentType = null; }
                     }
@@ -529,14 +529,14 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     propertyValue = CheckServiceStatusForContentApproval(false, olist);
                     if (string.IsNullOrEmpty(propertyValue))
                     {
-                        MetadataContentApprovalStatusOptions folderApprovalStatus = _mappingSettings.MetadataSettings.FolderContentApprovalStatus;
+                        ContentApprovalStatusOptions folderApprovalStatus = _mappingSettings.MetadataSettings.FolderContentApprovalStatus;
                         switch (folderApprovalStatus)
                         {
-                            case MetadataContentApprovalStatusOptions.asUsingEmpty:
+                            case ContentApprovalStatusOptions.None:
                                 propertyValue = string.Empty;
                                 approvalType = SPContentApprovalStatusType.contApp_Pending;
                                 break;
-                            case MetadataContentApprovalStatusOptions.asUsingFields:
+                            case ContentApprovalStatusOptions.MetadataFileColumn:
                                 if (metadataDetails != null && metadataDetails.Count > 0)
                                 {
                                     if (metadataDetails.ContainsKey(_mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName.ToLower()))
@@ -546,11 +546,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 }
                                 break;
 
-                            case MetadataContentApprovalStatusOptions.asUsingFileProperties:
+                            case ContentApprovalStatusOptions.FromCustomProperty:
                             // Publishing status is read the same way as a file property. Either
                             // way the value is lower-cased before mapping, while field and
                             // evaluate values are passed as they are.
-                            case MetadataContentApprovalStatusOptions.asUsingPublishingStatus:
+                            case ContentApprovalStatusOptions.FromSummaryProperty:
                                 string columnValue = string.Empty;
                                 if (_taskType != ValueConstants.XPLICA_IMPORT)
                                 { columnValue = FetchFileProperties(_mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, absLocalPath, out propertyValue); }
@@ -563,7 +563,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 { approvalType = SetContentApprovalStatus(olist, columnValue.ToLower().ToString(), true, out propertyValue); }
                                 break;
 
-                            case MetadataContentApprovalStatusOptions.asUsingEvaluate:
+                            case ContentApprovalStatusOptions.UseFunction:
                                 string evaluatedValue = string.Empty;
                                 evaluatedValue = Evaluate(_mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, metadataDetails, absLocalPath, out propertyValue);
                                 // An empty evaluation result skips the mapping, and the status
@@ -573,7 +573,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 { approvalType = SetContentApprovalStatus(olist, evaluatedValue, true, out propertyValue); }
                                 break;
 
-                            case MetadataContentApprovalStatusOptions.asUsingConstant:
+                            case ContentApprovalStatusOptions.UseSpecifiedValue:
                                 if (!string.IsNullOrEmpty(_mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName))
                                 { approvalType = SetContentApprovalStatus(olist, _mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName, true, out propertyValue); }
                                 break;
@@ -654,11 +654,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 // The settings object is checked for null before MetadataSettings is read. If it
                 // is null, the && stops, and an empty comment is returned.
                 if ((object)_mappingSettings != null &&
-                    _mappingSettings.MetadataSettings.FolderContentApprovalStatus != MetadataContentApprovalStatusOptions.asUsingEmpty)
+                    _mappingSettings.MetadataSettings.FolderContentApprovalStatus != ContentApprovalStatusOptions.None)
                 {
                     switch (_mappingSettings.MetadataSettings.FolderApproverCommentsOption)
                     {
-                        case MetadataApproverCommentOptions.UsingFields:
+                        case ApproverCommentOptions.MetadataFileColumn:
                             if (metadataDetails != null && metadataDetails.Count > 0)
                             {
                                 // Problems go into columnValue, which is never logged or returned.
@@ -669,17 +669,17 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 { columnValue = ValueConstants.SP_COLUMN_NOTFOUND + _mappingSettings.MetadataSettings.FolderContentApprovalStatusComment + ValueConstants.SP_NOT_AVAILABLE_IN_FILE; }
                             }
                             break;
-                        case MetadataApproverCommentOptions.UsingFileProperties:
-                        case MetadataApproverCommentOptions.UsingFolderProperties:
+                        case ApproverCommentOptions.FromCustomProperty:
+                        case ApproverCommentOptions.FromSummaryProperty:
                             if (_taskType != ValueConstants.XPLICA_IMPORT)
                             { propertyValue = FetchFileProperties(_mappingSettings.MetadataSettings.FolderContentApprovalStatusComment, absLocalPath, out columnValue); }
                             else
                             { columnValue = ValueConstants.SP_APPROVALCOMMENTS_NOT_APPLICABLE; }
                             break;
-                        case MetadataApproverCommentOptions.UsingEvaluate:
+                        case ApproverCommentOptions.UseFunction:
                             propertyValue = Evaluate(_mappingSettings.MetadataSettings.FolderContentApprovalStatusComment, metadataDetails, absLocalPath, out columnValue);
                             break;
-                        case MetadataApproverCommentOptions.Constant:
+                        case ApproverCommentOptions.UseSpecifiedValue:
                             // Only the constant option uses the approvalStatus argument, passed
                             // with the flag false. The check-in constant passes true.
                             propertyValue = GetApproverComments(_mappingSettings.MetadataSettings.FolderContentApprovalStatusComment, approvalStatus, false);

@@ -241,7 +241,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             }
             // These assignments run after the catch as well, so an unexpected exception still
             // returns the last date reached, or the initial time of the call.
-            folderSystemDateMetadata.MetadataValue = systemDate;
+            folderSystemDateMetadata.FieldValue = systemDate;
             folderSystemDateMetadata.SecondaryValue = universalSystemDate;
             return folderSystemDateMetadata;
 
@@ -251,7 +251,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// Assigns Folder Modified date based on  the metadata settings in the metadata container. 
         /// </summary>
         /// <param name="metadata">Metadata Parameters</param>
-        FolderSystemDateMetadata AssignFolderModifiedDate(Dictionary<string, object> metadata, ListDetails olist, DocumentDetails folderDetails, string absoluteSourcePath)
+        FolderSystemDateMetadata AssignFolderModifiedDate(Dictionary<string, object> metadata, ListDetails olist, RemoteFolder folderDetails, string absoluteSourcePath)
         {
             // Because this starts false, a failed alternate parse is reported as ErrorMessage.
             // Once an alternate value is used or defaulted, the message becomes a Warning.
@@ -466,7 +466,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             }
 
             // This runs on every path, including after an unexpected exception.
-            folderSystemDateMetadata.MetadataValue = systemDate;
+            folderSystemDateMetadata.FieldValue = systemDate;
             folderSystemDateMetadata.SecondaryValue = universalSystemDate;
             return folderSystemDateMetadata;
         }
@@ -643,7 +643,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
             // For user fields, MetadataValue holds the user ID string and SecondaryValue holds the
             // identity that GetSystemUserID filled in.
-            folderSystemDateMetadata.MetadataValue = systemUserID;
+            folderSystemDateMetadata.FieldValue = systemUserID;
             folderSystemDateMetadata.SecondaryValue = systemUserIdentity;
             return folderSystemDateMetadata;
 
@@ -653,7 +653,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// Assigns Folder Modified by system user based on  the metadata settings in the metadata container.
         /// </summary>
         /// <param name="metadata">Metadata Parameters</param>
-        FolderSystemDateMetadata AssignFolderModifiedBy(Dictionary<string, object> metadata, DocumentDetails folderDetails, string absoluteSourcePath)
+        FolderSystemDateMetadata AssignFolderModifiedBy(Dictionary<string, object> metadata, RemoteFolder folderDetails, string absoluteSourcePath)
         {
             bool isWarning = false;
             string sWarningOrError = String.Empty;
@@ -663,7 +663,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             FolderSystemDateMetadata folderSystemDateMetadata = null;
             Dictionary<string, object> metaDataInfo = null;
             ListDetails list = null;
-            DocumentDetails fileDetails = null;
+            RemoteFolder fileDetails = null;
             string path = string.Empty;
             try
             {
@@ -802,7 +802,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             }
             // These assignments run after the catch, so an exception yields whatever ID and
             // identity had been resolved by then.
-            folderSystemDateMetadata.MetadataValue = systemUserID;
+            folderSystemDateMetadata.FieldValue = systemUserID;
             folderSystemDateMetadata.SecondaryValue = systemUserIdentity;
             return folderSystemDateMetadata;
 

@@ -45,7 +45,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// <param name="columnsDetails">The columns details.</param>
         /// <returns></returns>
         private IEnumerable<FieldValues> AssignExternalMetadataValues(Dictionary<string, object> ometadataValues,
-            ListDetails olist, RemoteObjectDetails remoteDetails, FolderDetails oparentFolder,
+            ListDetails olist, RemoteObjectDetails remoteDetails, RemoteFolder oparentFolder,
             ContentTypes contentTypeDetails, Dictionary<DataColumn, Fields> columnsDetails)
         {
             // Returns null, not an empty list, when metadata is null, no columns are given, or the
@@ -55,7 +55,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             Dictionary<string, object> metadata = null;
             RemoteObjectDetails remoteObjectDetails = null;
             ContentTypes objContentTypeDetails = null;
-            FolderDetails folderDetails = null;
+            RemoteFolder folderDetails = null;
             Dictionary<DataColumn, Fields> columnDetails = null;
 
             Dictionary<string, string> folderMetadataValue = new Dictionary<string, string>();
@@ -148,7 +148,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         // A folder without a content type is never flagged,
                                         // because IsExRemoteObject makes the mandatory condition
                                         // false.
-                                        bool IsExRemoteObject = typeof(FolderDetails).Equals(remoteObjectDetails.GetType()) && objContentTypeDetails == null;
+                                        bool IsExRemoteObject = typeof(RemoteFolder).Equals(remoteObjectDetails.GetType()) && objContentTypeDetails == null;
 
                                         // A column is flagged only if all of these hold: it is
                                         // mandatory, it has no default value in the list, it has
@@ -224,7 +224,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// <param name="columnsDetails">The columns details.</param>
         /// <returns></returns>
         private IEnumerable<FieldValues> AssignMetadataValues(Dictionary<string, object> ometadataValues,
-            ListDetails olist, RemoteObjectDetails remoteDetails, FolderDetails oparentFolder,
+            ListDetails olist, RemoteObjectDetails remoteDetails, RemoteFolder oparentFolder,
             ContentTypes contentTypeDetails, Dictionary<MappingColumns, Fields> columnsDetails, string absolutePath = "")
         {
             List<FieldValues> metadataValues = null;
@@ -234,7 +234,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             Dictionary<MappingColumns, Fields> columnDetails = null;
             string absPath = string.Empty;
             ListDetails listDetails = null;
-            FolderDetails folderDetails = null;
+            RemoteFolder folderDetails = null;
             Dictionary<string, string> folderMetadataValue = new Dictionary<string, string>();
             try
             {
@@ -295,7 +295,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                                     bool IsFileMetadata = folderMetadataValue.ContainsKey(columnDetail.GetInternalName());
 
-                                    bool IsExRemoteObject = typeof(FolderDetails).Equals(remoteObjectDetails.GetType()) && objContentTypeDetails == null;
+                                    bool IsExRemoteObject = typeof(RemoteFolder).Equals(remoteObjectDetails.GetType()) && objContentTypeDetails == null;
 
                                     if (IsColumMandatory &&
                                         columnDetail.GetSPDefaultValue() == string.Empty &&
@@ -685,11 +685,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 absPath = oabsolutePath;
                 // A site item gets eight default columns, including check-in comments. A folder
                 // gets seven. The order of the array sets the order of the result list.
-                if (typeof(SiteDetails).Equals(objRemoteObject.GetType()))
+                if (typeof(RemoteFile).Equals(objRemoteObject.GetType()))
                 {
                     fieldValue = new FieldValues[8];
                     IsSite = true;
-                    SiteDetails siteDetails = objRemoteObject as SiteDetails;
+                    RemoteFile siteDetails = objRemoteObject as RemoteFile;
 
                     fieldValue[0] = AssignContentType(objMetadataValues, objList,
                        siteDetails,
@@ -708,10 +708,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     fieldValue[6] = AssignModifiedBy(objMetadataValues, siteDetails, absPath);
                     fieldValue[7] = AssignCheckInComments(objMetadataValues, absPath);
                 }
-                else if (typeof(FolderDetails).Equals(objRemoteObject.GetType()))
+                else if (typeof(RemoteFolder).Equals(objRemoteObject.GetType()))
                 {
                     fieldValue = new FieldValues[7];
-                    FolderDetails folderDetails = objRemoteObject as FolderDetails;
+                    RemoteFolder folderDetails = objRemoteObject as RemoteFolder;
 
                     fieldValue[0] = AssignFolderContentType(objMetadataValues, objList,
                        folderDetails,
@@ -767,7 +767,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// <returns></returns>
         private List<FieldValues> AssignCustomFieldsValue(Dictionary<string, object> ometadataValues, ListDetails olist,
             RemoteObjectDetails oremoteObject,
-            FolderDetails oparentFolder,
+            RemoteFolder oparentFolder,
             ContentTypes ocontentType,
             ListDetailsCache olistDetails,
             string oabsolutePath)
@@ -782,7 +782,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             RemoteObjectDetails objRemoteObject = null;
             ContentTypes objContentType = null;
             ListDetails objList = null;
-            FolderDetails objParentFolder = null;
+            RemoteFolder objParentFolder = null;
             ListDetailsCache objlistDetails = null;
             try
             {

@@ -30,10 +30,10 @@ using Pelvera.XPlica.Exporting.SOM;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using Attribute = Pelvera.XPlica.Exporting.XPlicaListManagement12.Attribute;
-using Field = Pelvera.XPlica.Exporting.XPlicaListManagement12.Field;
-using File = Pelvera.SharePoint.Remoting.File;
-using ProductGlobalSettings = Pelvera.DMS.ProductGlobalSettings;
-using SPFile = Pelvera.XPlica.Exporting.XPlicaListManagement12.SPFile;
+using Field = Pelvera.SharePoint.Lists.ListField;
+using File = Pelvera.SharePoint.Lists.RemoteFile;
+using ProductGlobalSettings = Pelvera.DocKIT.ProductGlobalSettings;
+using SPFile = Pelvera.SharePoint.Lists.RemoteFile;
 using SPUser = Microsoft.SharePoint.Client.User;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement

@@ -19,6 +19,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     using Pelvera.SharePoint.Remoting.RequestManagement;
     using Pelvera.XPlica.Exporting.SOM;
     using Pelvera.XPlica.Exporting.XPlicaListManagement12;
+    using File = Pelvera.SharePoint.Lists.RemoteFile;
 
 
     /// <summary>

@@ -443,7 +443,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         }
 
         //Get/Assign(Based on the NTFS Options)
-        private string GetRightsAndAssignRoles(Model.Remote.SPRemoteObject remoteObject, string sourcepath, bool IsEntry = false)
+        private string GetRightsAndAssignRoles(RemoteObjectDetails remoteObject, string sourcepath, bool IsEntry = false)
         {
             string assignPermissions = string.Empty;
             try
@@ -456,8 +456,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     List<MappingUsers> listOfUsers = null;
                     List<MappingUsers> listOfMappedPermissions = null;
                     List<MappingDomains> listOfDomains = null;
-                    Model.Remote.FileDetails fileDetails = null;
-                    Model.Remote.FolderDetails folderDetails = null;
+                    RemoteFile fileDetails = null;
+                    RemoteFolder folderDetails = null;
 
                     listOfUsers = new List<MappingUsers>();
                     listOfDomains = new List<MappingDomains>();
@@ -469,13 +469,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                     // An exact type match is required. A subclass of either details type leaves
                     // both locals null and isFileTask false.
-                    if (typeof(Model.Remote.FolderDetails).Equals(remoteObject.GetType()))
+                    if (typeof(RemoteFolder).Equals(remoteObject.GetType()))
                     {
-                        folderDetails = remoteObject as Model.Remote.FolderDetails;
+                        folderDetails = remoteObject as RemoteFolder;
                     }
-                    else if (typeof(Model.Remote.FileDetails).Equals(remoteObject.GetType()))
+                    else if (typeof(RemoteFile).Equals(remoteObject.GetType()))
                     {
-                        fileDetails = remoteObject as Model.Remote.FileDetails;
+                        fileDetails = remoteObject as RemoteFile;
                         isFileTask = true;
                     }
 
@@ -866,7 +866,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// then hands all bindings to AssignRolesAndPermissions in a single call. Messages for
         /// missing users or levels are added to errorMessage, while exceptions are logged.
         /// </summary>
-        private void GetNTFSPermissionsAndAssign(Model.Remote.SPRemoteObject remoteObject, string sourcepath, List<MappingUsers> usersList, ref string errorMessage)
+        private void GetNTFSPermissionsAndAssign(RemoteObjectDetails remoteObject, string sourcepath, List<MappingUsers> usersList, ref string errorMessage)
         {
             try
             {
@@ -881,15 +881,15 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 listOfPermissions = new List<MappingPermissions>();
                 dicRoles = new Dictionary<Microsoft.SharePoint.Client.Principal, Microsoft.SharePoint.Client.RoleDefinitionBindingCollection>();
 
-                if (typeof(Model.Remote.FolderDetails).Equals(remoteObject.GetType()))
+                if (typeof(RemoteFolder).Equals(remoteObject.GetType()))
                 {
-                    Model.Remote.FolderDetails folderDetails = remoteObject as Model.Remote.FolderDetails;
+                    RemoteFolder folderDetails = remoteObject as RemoteFolder;
                     fullPath = folderDetails.FolderPath;
                     oConnectionDetails = folderDetails.ConnectionDetails;
                 }
-                else if (typeof(Model.Remote.FileDetails).Equals(remoteObject.GetType()))
+                else if (typeof(RemoteFile).Equals(remoteObject.GetType()))
                 {
-                    Model.Remote.FileDetails fileDetails = remoteObject as Model.Remote.FileDetails;
+                    RemoteFile fileDetails = remoteObject as RemoteFile;
                     fullPath = fileDetails.RelativeUrl;
                     // The flag is set for files only and is passed on to
                     // AssignRolesAndPermissions.

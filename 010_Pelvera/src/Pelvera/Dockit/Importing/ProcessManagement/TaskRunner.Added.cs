@@ -8,6 +8,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
+using System.Linq;
 using System.Text;
 using System.Xml.Linq;
 using Pelvera.Windows.Application.Logging;
@@ -329,8 +330,277 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             _textDelimiter = _productSettings.JetTextDelimiter;
         }
 
+        #region Content type of an item (carried over from 023 TaskRunnerCore.16 SetContentType, over the one target model)
+        // Messages of the content type step (placeholders holding their own names, BUILD.md).
+        private const string ContentTypeNotApplicable = nameof(ContentTypeNotApplicable);
+        private const string ContentTypeNotFound = nameof(ContentTypeNotFound);
+
+        /// <summary>
+        /// Gives the item (a file or folder) the library's content type of the given name or id: the content type and
+        /// content type id fields are set on the item and contentType is the type found. Returns an empty string on
+        /// success, otherwise a message: a type that is not found, or whose id does not fit the item (documents
+        /// 0x0101, folders 0x0120), is not applied.
+        /// </summary>
+        private string SetContentType(Pelvera.SharePoint.Lists.RemoteItem target, string contentTypeName, Pelvera.SharePoint.Lists.ListField contentTypeField, Pelvera.SharePoint.Lists.ListField contentTypeIdField, ref Microsoft.SharePoint.Client.ContentType contentType)
+        {
+            string result = string.Empty;
+            try
+            {
+                contentType = null;
+                if (contentTypeName != null)
+                {
+                    contentType = target.List.GetContentType(contentTypeName.Trim());
+                    string prefix = target is Pelvera.SharePoint.Lists.RemoteFolder ? "0x0120" : "0x0101";
+                    if (contentType != null && contentType.StringId.StartsWith(prefix, StringComparison.InvariantCultureIgnoreCase))
+                    {
+                        if (contentTypeField != null)
+                            target.SetFieldValue(contentTypeField.GetInternalName(), contentType.Name);
+                        if (contentTypeIdField != null)
+                            target.SetFieldValue(contentTypeIdField.GetInternalName(), contentType.StringId);
+                    }
+                    else
+                    {
+                        result = string.Format(ContentTypeNotApplicable, contentTypeName);
+                    }
+                    if (contentType == null)
+                    {
+                        result = string.Format(ContentTypeNotFound, contentTypeName);
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(nameof(TaskRunner), nameof(SetContentType), ex.Message);
+            }
+            return result;
+        }
+        #endregion
+
+        #region Value of a field of an item
+        /// <summary>
+        /// Sets a mapped value on a field of the item being imported (TaskRunner.5, 28): managed-metadata fields through
+        /// SetMetadataValueForTaxonomy, external-data fields through SetMetadataValueForBDC, any other field as it
+        /// stands. compiledValue is the value as set for the field; the result is the message of what failed (empty
+        /// when nothing did).
+        /// </summary>
+        private string SetMetadataValue(Pelvera.SharePoint.Lists.RemoteItem remoteObject, Pelvera.SharePoint.Lists.ListField field, string value, out string compiledValue)
+        {
+            string type = field.GetMappingType();
+            if (type.StartsWith("TaxonomyFieldType", StringComparison.OrdinalIgnoreCase))
+                return SetMetadataValueForTaxonomy(remoteObject, field, value, out compiledValue);
+            if (string.Equals(type, "BusinessData", StringComparison.OrdinalIgnoreCase))
+                return SetMetadataValueForBDC(remoteObject, field, value, out compiledValue);
+            compiledValue = value;
+            remoteObject.SetFieldValue(field.GetInternalName(), value);
+            return string.Empty;
+        }
+        #endregion
+
+        #region System data of an item (carried over from 018 TaskRunnerCore.40 PersistSystemData, over the item's default fields)
+        /// <summary>
+        /// Writes the item's system dates, users and approval status, as the mapping asks, through the server service
+        /// (_x64updater): the values are the item's default fields (DefaultItemFields), dates in universal time where
+        /// one was read. Nothing is written without the service. Always returns true: the service's client logs failures.
+        /// </summary>
+        private bool PersistSystemData(Pelvera.SharePoint.Lists.List list, Pelvera.SharePoint.Lists.RemoteItem item, FieldValues[] defaultFields)
+        {
+            if (_x64updater == null || !_x64updater.CanUpdateSystemMetadata || _mappingSettings == null || defaultFields == null || defaultFields.Length <= (int)DefaultItemFields.HTMLCONVERSIONMODIFIEDBY)
+                return true;
+            bool isFolder = item is Pelvera.SharePoint.Lists.RemoteFolder;
+            MetadataSettings settings = _mappingSettings.MetadataSettings;
+            var details = new Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateDetails();
+            details.UpdateType = Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateType.UpdateNone;
+            details.IsFolder = isFolder;
+            // The item gets no new version from the system update.
+            details.SuppressVersion = true;
+
+            FieldValues status = defaultFields[(int)DefaultItemFields.FILECONTENTAPPROVALSTATUS];
+            if (list.IsContentApprovalEnabled && status != null && status.FieldValue is SPContentApprovalStatusType && (SPContentApprovalStatusType)status.FieldValue != SPContentApprovalStatusType.Undefined)
+            {
+                details.UpdateType |= Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateType.UpdateApprovalStatus;
+                details.ApprovalStatusType = (Pelvera.XPlica.Exporting.XPlicaListManagement12.SPContentApprovalStatusType)(int)(SPContentApprovalStatusType)status.FieldValue;
+                details.Comment = Convert.ToString(defaultFields[(int)DefaultItemFields.FILECONTENTAPPROVALSTATUS_APPROVALCOMMENTS]?.FieldValue);
+            }
+
+            if (isFolder ? settings.ImportFolderCreatedDate : settings.ImportFileCreatedDate)
+            {
+                details.UpdateType |= Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateType.UpdateSystemDates;
+                details.SystemDateUpdateType |= Pelvera.XPlica.Exporting.XPlicaListManagement12.SPSystemDateUpdateType.UpdateCreated;
+                details.CreatedKind = SystemDate(defaultFields[(int)DefaultItemFields.FILECREATEDDATE], out details.Created);
+            }
+            if (isFolder ? settings.ImportFolderModifiedDate : settings.ImportFileModifiedDate)
+            {
+                details.UpdateType |= Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateType.UpdateSystemDates;
+                details.SystemDateUpdateType |= Pelvera.XPlica.Exporting.XPlicaListManagement12.SPSystemDateUpdateType.UpdateLastModified;
+                details.ModifiedKind = SystemDate(defaultFields[(int)DefaultItemFields.FILEMODIFIEDDATE], out details.Modified);
+            }
+            if (isFolder ? settings.ImportFolderCreatedBy : settings.ImportFileCreatedBy)
+            {
+                details.UpdateType |= Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateType.UpdateSystemUsers;
+                details.SystemUserUpdateType |= Pelvera.XPlica.Exporting.XPlicaListManagement12.SPSystemUserUpdateType.UpdateCreatedBy;
+                details.CreatedBy = SystemUser(defaultFields[(int)DefaultItemFields.HTMLCONVERSIONCREATEDBY]);
+            }
+            if (isFolder ? settings.ImportFolderModifiedBy : settings.ImportFileModifiedBy)
+            {
+                details.UpdateType |= Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateType.UpdateSystemUsers;
+                details.SystemUserUpdateType |= Pelvera.XPlica.Exporting.XPlicaListManagement12.SPSystemUserUpdateType.UpdateLastModifiedBy;
+                details.ModifiedBy = SystemUser(defaultFields[(int)DefaultItemFields.HTMLCONVERSIONMODIFIEDBY]);
+            }
+
+            if (details.UpdateType != Pelvera.XPlica.Exporting.XPlicaListManagement12.SPMetadataUpdateType.UpdateNone)
+            {
+                if (isFolder)
+                    _x64updater.UpdateSystemMetadataForFolder(item.GetUrl(), details);
+                else
+                    _x64updater.UpdateSystemMetadata(item.GetUrl(), details);
+            }
+            return true;
+        }
+
+        /// <summary>A date default field's value: its universal time when one was read, else the local time.</summary>
+        private static Pelvera.XPlica.Exporting.XPlicaListManagement12.SPSystemDateTimeKind SystemDate(FieldValues field, out DateTime value)
+        {
+            if (field != null && field.SecondaryValue is DateTime && (DateTime)field.SecondaryValue != DateTime.MinValue)
+            {
+                value = (DateTime)field.SecondaryValue;
+                return Pelvera.XPlica.Exporting.XPlicaListManagement12.SPSystemDateTimeKind.Utc;
+            }
+            value = field != null && field.FieldValue is DateTime ? (DateTime)field.FieldValue : DateTime.MinValue;
+            return Pelvera.XPlica.Exporting.XPlicaListManagement12.SPSystemDateTimeKind.Local;
+        }
+
+        /// <summary>A user default field's value: the user's identity where one was resolved, else the value read.</summary>
+        private static string SystemUser(FieldValues field)
+        {
+            if (field == null)
+                return string.Empty;
+            return Convert.ToString(field.SecondaryValue ?? field.FieldValue);
+        }
+        #endregion
+
+        #region Name and length rules of a destination (carried over from the other copy, DocumentImport/ImportTask.25:
+        // IsValidFileName and IsWithinLengthLimits)
+        // The reserved name marker and prefix of that copy's string table (placeholders holding their own names, BUILD.md).
+        private const string ReservedNameMarker = nameof(ReservedNameMarker);
+        private const string ReservedNamePrefix = nameof(ReservedNamePrefix);
+
+        /// <summary>
+        /// Checks only the last path segment, with its extension removed. The online character set is smaller than the
+        /// on-premises one; allowEscapeChars (SharePoint 2013 or later, TaskRunner.13, 14) also lets '#' and '%' through.
+        /// </summary>
+        private bool IsValidFileName(string path, bool isOnline, bool allowEscapeChars)
+        {
+            string name = path;
+            char[] invalidCharacters = new char[] { '"', '#', '%', '&', '*', ':', '<', '>', '?', '/', '{', '|', '}', '~', '\\' };
+            char[] invalidOnlineCharacters = new char[] { '\\', '/', ':', '*', '?', '"', '<', '>', '|', '#', '%' };
+            if (allowEscapeChars)
+            {
+                invalidCharacters = invalidCharacters.Where(c => c != '#' && c != '%').ToArray();
+                invalidOnlineCharacters = invalidOnlineCharacters.Where(c => c != '#' && c != '%').ToArray();
+            }
+
+            int slashIndex = path.LastIndexOf('/');
+            if (slashIndex != -1 && slashIndex + 1 != path.Length)
+            {
+                name = path.Substring(slashIndex + 1);
+            }
+            int dotIndex = name.LastIndexOf('.');
+            if (dotIndex != -1)
+            {
+                name = name.Substring(0, dotIndex);
+            }
+
+            if (isOnline)
+            {
+                return !name.EndsWith(ReservedNameMarker) && name.IndexOfAny(invalidOnlineCharacters) == -1;
+            }
+            if (name.StartsWith(ReservedNameMarker) || name.StartsWith(ReservedNamePrefix) || name.EndsWith(ReservedNameMarker))
+            {
+                return false;
+            }
+            return name.IndexOfAny(invalidCharacters) == -1;
+        }
+
+        /// <summary>Online a name may have up to 256 characters and the path up to 250; on premises 128 and 260.</summary>
+        private bool IsValidLength(string path, bool isOnline)
+        {
+            string name = string.Empty;
+            int slashIndex = path.LastIndexOf('/');
+            if (slashIndex != -1 && slashIndex + 1 != path.Length)
+            {
+                name = path.Substring(slashIndex + 1);
+            }
+            if (isOnline)
+            {
+                return name.Length <= 256 && path.Length <= 250;
+            }
+            return name.Length <= 128 && path.Length <= 260;
+        }
+        #endregion
+
+        #region Content approval status of an item (carried over from 023 TaskRunner.Sharepoint.Core SetContentApprovalStatus)
+        private const string ContentApprovalStatusNotValid = nameof(ContentApprovalStatusNotValid);
+
+        /// <summary>
+        /// The approval status named by a value (Approved, Rejected or Denied, Pending, Draft, Scheduled; case and
+        /// surrounding blanks ignored). The default is Approved; a file in a library with content approval starts as
+        /// Pending. A value that names no status keeps the default and gives a message naming it.
+        /// </summary>
+        private SPContentApprovalStatusType SetContentApprovalStatus(Pelvera.SharePoint.Lists.List list, string contentApprovalStatus, bool isFolder, out string errorMessage)
+        {
+            errorMessage = string.Empty;
+            SPContentApprovalStatusType status = SPContentApprovalStatusType.Approved;
+            try
+            {
+                if (!isFolder && list.IsContentApprovalEnabled)
+                    status = SPContentApprovalStatusType.Pending;
+                if (contentApprovalStatus != null)
+                {
+                    string name = contentApprovalStatus.Trim();
+                    if (string.Equals(name, "Rejected", StringComparison.InvariantCultureIgnoreCase))
+                        name = SPContentApprovalStatusType.Denied.ToString();
+                    SPContentApprovalStatusType named;
+                    if (Enum.TryParse(name, true, out named) && named <= SPContentApprovalStatusType.Scheduled && !int.TryParse(name, out _))
+                        status = named;
+                    else
+                        errorMessage = string.Format(ContentApprovalStatusNotValid, contentApprovalStatus);
+                }
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(nameof(TaskRunner), nameof(SetContentApprovalStatus), ex.Message);
+            }
+            return status;
+        }
+        #endregion
+
         /// <summary>The target library of the entry being imported (TaskRunner.15 opens it through the web of the entry's destination).</summary>
         internal Pelvera.SharePoint.Lists.List _list;
+
+        /// <summary>The web of the entry's destination and the connection it was found through (TaskRunner.15).</summary>
+        private Pelvera.SharePoint.Lists.TargetWeb _web;
+        private Pelvera.SharePoint.Remoting.RequestManagement.SPRequestManager _destinationRequestManager;
+
+        /// <summary>The target folder of the entry (TaskRunner.15) and the document set that later files go into (TaskRunner.22, 17).</summary>
+        private Pelvera.SharePoint.Lists.RemoteFolder _folder;
+        private Pelvera.SharePoint.Lists.RemoteFolder _docSetFolder;
+        /// <summary>The content type of the folder last processed (TaskRunner.22 sets it, TaskRunner.17 reads it).</summary>
+        private Microsoft.SharePoint.Client.ContentType _folderCType;
+
+        // The request parity a connection is opened with, as the list pages make it (carried over from 022
+        // SharePointLibraryLists.RequestParityProvider; its key values are the first commit's placeholders, and
+        // HttpRequestManager checks the parity as it stands).
+        private const string REQUEST_PARITY = "cn=Remoting,cn=ObjectModel,ou=ROM,O=Pelvera Software Systems,rt=RPC,rt=SOAP,rp=ManageRequest";
+        private const string PARITY_PASSPHRASE = "<passphrase>";
+        private const string PARITY_SALTVALUE = "<salt>";
+        private const int PARITY_ITERATIONS = 367;
+        private const string PARITY_INITVECTOR = "<init-vector>";
+        private const short PARITY_KEYSIZE = 256;
+
+        private static string GetRequestParity()
+        {
+            return Cryptographer.AesEncrypt(PARITY_PASSPHRASE, PARITY_SALTVALUE, PARITY_INITVECTOR, PARITY_ITERATIONS, REQUEST_PARITY, PARITY_KEYSIZE);
+        }
 
         #region Counters of the run and its imported items (each file and folder step ends in one of these)
         // The counters feed the progress and the summary (TaskRunner.26, TaskRunner.20); the library statistics and

@@ -27,6 +27,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public bool CanAllowDocumentSet { get; set; }
         public FolderTraversalOption FolderImportOption { get; set; } = FolderTraversalOption.AllFilesAndFolders;
         public TaskRunner.FolderOption FolderUpdateOption { get; set; } = TaskRunner.FolderOption.UpdateTopFolderOnly;
+        /// <summary>The target folder the row's item goes in (TaskRunner.15 sets it once the destination is checked).</summary>
+        public Pelvera.SharePoint.Lists.RemoteFolder ParentFolder { get; set; }
     }
 
     /// <summary>A file or folder prepared for import.</summary>
@@ -41,6 +43,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public string DocumentVersion { get; set; } = string.Empty;
         public double Size { get; set; }
         public bool DoNotImportWithErrors { get; set; }
+        /// <summary>The metadata read for the item and the target folder it goes in.</summary>
+        public System.Collections.Generic.Dictionary<string, object> Values { get; set; }
+        public Pelvera.SharePoint.Lists.RemoteFolder ParentFolder { get; set; }
         /// <summary>The source object (a file or folder of the source store); callers cast it to what they expect.</summary>
         public object RemoteObject { get; set; }
         public ActivityLogData Tracker { get; set; }
@@ -56,8 +61,14 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public string SourcePath { get; set; } = string.Empty;
         public string DocumentVersion { get; set; } = string.Empty;
         public double SourceSize { get; set; }
-        public object remoteObject { get; set; }
+        public Pelvera.SharePoint.Lists.RemoteItem remoteObject { get; set; }
         public ActivityLogData Tracker { get; set; }
+        /// <summary>The item's default fields in AssignDefaultFieldsValue's order (content type, approval status, approver
+        /// comment, created, modified, created by, modified by, check-in comment) and its mapped fields.</summary>
+        public FieldValues[] DefaultFields { get; set; }
+        public FieldValues[] CustomFields { get; set; }
+        /// <summary>The choice fields whose choices the item's values extend, with the values to add.</summary>
+        public System.Collections.Generic.Dictionary<ChoiceType, System.Collections.Specialized.StringCollection> UpdateChoiceFields { get; set; }
     }
 
     /// <summary>A folder of the source tree on its way to the destination.</summary>
@@ -70,27 +81,23 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public bool IsNewFolder { get; set; }
         public bool IsUpdateMetadata { get; set; }
         public bool IsCreateAsDocumentSet { get; set; }
+        /// <summary>The folder in the target library, the folder it goes in, its library and the metadata read for it.</summary>
+        public Pelvera.SharePoint.Lists.RemoteFolder Folder { get; set; }
+        public Pelvera.SharePoint.Lists.RemoteFolder ParentFolder { get; set; }
+        public Pelvera.SharePoint.Lists.List ParentList { get; set; }
+        public System.Collections.Generic.Dictionary<string, object> MetadaValues { get; set; }
     }
 
-    /// <summary>A folder's system date or user as TaskRunner.4 resolves it: the value, its second form (universal time or
-    /// the user's identity) and what went wrong.</summary>
-    public class FolderSystemDateMetadata
+    /// <summary>A term value holding characters a term may not have (TaskRunner.2 throws it when creating missing terms
+    /// and collects the values that raise it).</summary>
+    public class InvalidTermCharactersException : Exception
     {
-        public string MetadataName { get; set; } = string.Empty;
-        public object MetadataValue { get; set; }
-        public object SecondaryValue { get; set; }
-        public string Warning { get; set; } = string.Empty;
-        public string ErrorMessage { get; set; } = string.Empty;
-    }
+        public InvalidTermCharactersException(string termValue)
+            : base(termValue)
+        {
+            TermValue = termValue;
+        }
 
-    /// <summary>A file's approval status, approver comment or system date as TaskRunner.ReviewApprovalSettings resolves
-    /// it: the activity, the value (and its universal time for dates) and what went wrong.</summary>
-    public class TargetFileContentApprovalStatus
-    {
-        public string Action { get; set; } = string.Empty;
-        public object Value { get; set; }
-        public DateTime ValueUtc { get; set; }
-        public string ActionString { get; set; } = string.Empty;
-        public string ErrorMessage { get; set; } = string.Empty;
+        public string TermValue { get; }
     }
 }

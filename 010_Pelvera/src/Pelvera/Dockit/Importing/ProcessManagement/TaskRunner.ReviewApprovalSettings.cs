@@ -36,7 +36,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             Dictionary<string, object> _metadata = null;
             ListDetails _olist = null;
             string _absoluteSourcePath = string.Empty;
-            XPlicaListManagement12.SPContentApprovalStatusType _ctype = XPlicaListManagement12.SPContentApprovalStatusType.Undefined;
+            SPContentApprovalStatusType _ctype = SPContentApprovalStatusType.Undefined;
 
             try
             {
@@ -58,14 +58,14 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         {
                             // Approved needs no lookup; Undefined is returned with no message, and
                             // the comments method also skips its work for this option.
-                            case MetadataContentApprovalStatusOptions.Approved:
+                            case ContentApprovalStatusOptions.Approved:
                                 _errorMessage = string.Empty;
-                                _ctype = XPlicaListManagement12.SPContentApprovalStatusType.Undefined;
+                                _ctype = SPContentApprovalStatusType.Undefined;
                                 break;
-                            // Despite the option name, the column name setting itself is passed as
+                            // The column name setting itself is passed as
                             // the status text; an empty setting leaves the status Undefined with
                             // no error.
-                            case MetadataContentApprovalStatusOptions.SystemDate:
+                            case ContentApprovalStatusOptions.UseSpecifiedValue:
                                 #region Fetch Values From - System date
                                 if (!string.IsNullOrEmpty(_mappingSettings.MetadataSettings.FileContentApprovalStatusColumnName))
                                 {
@@ -74,7 +74,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 }
                                 #endregion
                                 break;
-                            case MetadataContentApprovalStatusOptions.Keyword:
+                            case ContentApprovalStatusOptions.MetadataFileColumn:
                                 #region Fetch Values From - keyword
                                 // When metadata is null or empty no error is set, so the status
                                 // stays Undefined and no fallback is tried.
@@ -95,8 +95,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 }
                                 #endregion
                                 break;
-                            case MetadataContentApprovalStatusOptions.MetadataFile:
-                            case MetadataContentApprovalStatusOptions.MetadataFolder:
+                            case ContentApprovalStatusOptions.FromCustomProperty:
+                            case ContentApprovalStatusOptions.FromSummaryProperty:
                                 #region Fetch metadata File
                                 // Metadata files are not read for migration tasks; the error set
                                 // here makes the alternate status logic below run.
@@ -123,7 +123,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 }
                                 #endregion
                                 break;
-                            case MetadataContentApprovalStatusOptions.Script:
+                            case ContentApprovalStatusOptions.UseFunction:
                                 // Both calls write to the same _errorMessage, and the outer call's
                                 // out assignment replaces whatever Evaluate reported, so only the
                                 // message from SetContentApprovalStatus reaches the fallback check
@@ -135,7 +135,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             // the approval status value, with no error message.
                             default:
                                 _errorMessage = string.Empty;
-                                _ctype = _mappingSettings.MetadataSettings.FileContentApprovalStatus;
+                                _ctype = (SPContentApprovalStatusType)_mappingSettings.MetadataSettings.FileContentApprovalStatus;
                                 break;
                         }
                         #endregion
@@ -242,7 +242,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         // with no message.
                         switch (_mappingSettings.MetadataSettings.FileApproverCommentsOption)
                         {
-                            case MetadataApproverCommentOptions.Keyword:
+                            case ApproverCommentOptions.MetadataFileColumn:
                                 #region Fetch Values From Keywords
                                 // With null or empty metadata no error is set and the comment
                                 // stays empty.
@@ -261,18 +261,18 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 }
                                 #endregion
                                 break;
-                            case MetadataApproverCommentOptions.Default:
+                            case ApproverCommentOptions.UseSpecifiedValue:
                                 // The chosen approval status is passed so the default comment can
                                 // depend on it.
                                 _comments = this.GetApproverComments(_mappingSettings.MetadataSettings.FileContentApprovalStatusComment, approvalStatus, false);
                                 break;
-                            case MetadataApproverCommentOptions.Expression:
+                            case ApproverCommentOptions.UseFunction:
                                 #region Fetch Values From Scripts
                                 _comments = this.Evaluate(_mappingSettings.MetadataSettings.FileContentApprovalStatusComment, _metadata, _absoluteSourcePath, out _errorMessage);
                                 #endregion
                                 break;
-                            case MetadataApproverCommentOptions.Xml:
-                            case MetadataApproverCommentOptions.SidecarFile:
+                            case ApproverCommentOptions.FromCustomProperty:
+                            case ApproverCommentOptions.FromSummaryProperty:
                                 // Migration tasks do not read metadata files; the message is only
                                 // logged and the comment stays empty.
                                 if (_taskType != StringEnum.Instance.Migration)
@@ -287,7 +287,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     _errorMessage = StringEnum.Instance.CannotFetchXMLMigrationAssignPlainText;
                                 }
                                 break;
-                            case MetadataApproverCommentOptions.Text:
+                            case ApproverCommentOptions.UsePlainText:
                                 #region Fetch Values From Plain text
                                 // The setting value itself is the comment text.
                                 _comments = _mappingSettings.MetadataSettings.FileContentApprovalStatusComment;

@@ -221,5 +221,32 @@ Namespace Pelvera.Windows.Application.Data
 
 #End Region
 
+#Region " Workbook of a run "
+
+        ' The importer's runs (010 TaskRunner.16, 19) keep their content workbook open while they run.
+        Private _document As SpreadsheetDocument
+
+        ''' <summary>
+        ''' Whether the workbook is opened to prepare a run (count its items) rather than to run it.
+        ''' </summary>
+        Public Property IsPreparation As Boolean
+
+        ''' <summary>
+        ''' Opens the workbook read-only for a run; Close releases it.
+        ''' </summary>
+        Public Sub Initialize(ByVal filePath As String, ByVal sheetName As String)
+            Close()
+            _document = SpreadsheetDocument.Open(filePath, False)
+        End Sub
+
+        Public Sub Close()
+            If _document IsNot Nothing Then
+                _document.Dispose()
+                _document = Nothing
+            End If
+        End Sub
+
+#End Region
+
     End Class
 End Namespace

@@ -1,3 +1,4 @@
+using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
@@ -63,6 +64,27 @@ namespace Pelvera.Dockit.Importing.Model.IO
         public static string Name(string path, bool withExtension)
         {
             return withExtension ? System.IO.Path.GetFileName(path) : System.IO.Path.GetFileNameWithoutExtension(path);
+        }
+
+        /// <summary>The file's extension with its dot (TaskRunner.13 fills the rule table's extension column with it).</summary>
+        public static string Extention(string path)
+        {
+            return System.IO.Path.GetExtension(path);
+        }
+
+        /// <summary>The dates, size and name of a file or folder (TaskRunner.13, 14 fill the rule table with them; a folder
+        /// has no length).</summary>
+        public static FileContentProperties GetFileProperties(string path)
+        {
+            FileSystemInfo info = System.IO.Directory.Exists(path) ? (FileSystemInfo)new DirectoryInfo(path) : new FileInfo(path);
+            return new FileContentProperties
+            {
+                CreationTime = info.CreationTime,
+                LastWriteTime = info.LastWriteTime,
+                LastAccessTime = info.LastAccessTime,
+                FileLength = info is FileInfo file ? file.Length : 0,
+                FileName = info.Name
+            };
         }
 
         /// <summary>The folder that holds the file.</summary>
@@ -133,5 +155,32 @@ namespace Pelvera.Dockit.Importing.Model.IO
     public static class Path
     {
         public const string Separator2 = "/";
+        /// <summary>The separator of the source's local paths (TaskRunner.10 ends and joins folder paths with it).</summary>
+        public const string SeparatorChar = "\\";
+    }
+
+    /// <summary>Opening and moving the source's files by their full paths (TaskRunner.6 opens the file to upload, TaskRunner.10
+    /// moves imported files after the run).</summary>
+    public static class LongPathReader
+    {
+        public static FileStream Open(string path, FileMode mode, FileAccess access, FileShare share, int bufferSize, System.IO.FileOptions options)
+        {
+            return new FileStream(path, mode, access, share, bufferSize > 0 ? bufferSize : 4096, options);
+        }
+
+        public static void Move(string sourcePath, string destinationPath)
+        {
+            System.IO.File.Move(sourcePath, destinationPath);
+        }
+    }
+
+    /// <summary>What GetFileProperties reads of a file or folder.</summary>
+    public class FileContentProperties
+    {
+        public DateTime CreationTime { get; set; }
+        public DateTime LastWriteTime { get; set; }
+        public DateTime LastAccessTime { get; set; }
+        public long FileLength { get; set; }
+        public string FileName { get; set; }
     }
 }
