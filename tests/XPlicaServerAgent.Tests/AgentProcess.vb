@@ -92,7 +92,10 @@ Public NotInheritable Class AgentProcess
         Dim watch As Stopwatch = Stopwatch.StartNew()
         While watch.Elapsed < timeout
             Try
-                CreateClient(agentPort).UpdateExportRequest(Guid.NewGuid().ToString(), String.Empty)
+                ' A short timeout: a call that the closing host accepted but never answers must not use up the wait.
+                Dim binding As New BasicHttpBinding() With {.SendTimeout = TimeSpan.FromSeconds(5), .ReceiveTimeout = TimeSpan.FromSeconds(5)}
+                Dim factory As New ChannelFactory(Of ISharePointAgent)(binding, New EndpointAddress("http://127.0.0.1:" & agentPort & "/SPHost"))
+                factory.CreateChannel().UpdateExportRequest(Guid.NewGuid().ToString(), String.Empty)
                 Return True
             Catch ex As Exception
                 ' Refused, reset, or (while the host closes) an empty reply, which Mono's WCF client fails on.
