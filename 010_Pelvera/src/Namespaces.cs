@@ -217,3 +217,9 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement11 { }
 namespace Pelvera.XPlica.Exporting.XPlicaListManagement15 { }
 namespace Pelvera.XPlica.Exporting.XPlicaWorkflowManagement { }
 namespace SPUserProfilePropertyManagerPelvera { }
+namespace Pelvera.DMS.MetadataType { }
+namespace Pelvera.Dockit.LibraryObjectLibrary.Isos { }
+namespace Pelvera.Dockit.ModelLibrary.ModelObject { }
+namespace Pelvera.SharePoint.Importing.ImportingService { }
+namespace Pelvera.SharePoint.Remoting.Web { }
+namespace Pelvera.XPlica.Exporting.XPlicaListManagement12.Attribute { }

@@ -41,6 +41,9 @@ namespace Pelvera.SharePoint.Remoting.RequestManagement
         /// <summary>Whether the target is SharePoint Online (TaskRunner.13 checks names and lengths by its rules).</summary>
         public bool IsOffice365Site => SharepointType == SharePointType.SharePointOnline;
 
+        /// <summary>The same check under the name TaskRunner.14 calls it by, in the places where TaskRunner.13 reads IsOffice365Site.</summary>
+        public bool IsNetworkConnectionAvailable() { return IsOffice365Site; }
+
         public ManagedServiceType ServiceType => SharepointType == SharePointType.SharePointOnline ? ManagedServiceType.SharePointOnline : ManagedServiceType.SharePointOnPremise;
 
         /// <summary>Signs in and finds the web that holds <paramref name="url"/> (a web, library or folder URL).</summary>

@@ -746,7 +746,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public const string DIRECTORYINFO_SECURITY_EXCEPTION_MESSAGE = nameof(DIRECTORYINFO_SECURITY_EXCEPTION_MESSAGE);
         public const string EXCEL_FILE_EXTENSION = nameof(EXCEL_FILE_EXTENSION);
         public const string FORWARDSLASH = nameof(FORWARDSLASH);
-        public const string FORWARDSLASH_CHARACTER = nameof(FORWARDSLASH_CHARACTER);
+        public static readonly char[] FORWARDSLASH_CHARACTER = nameof(FORWARDSLASH_CHARACTER).ToCharArray();
         public const string IMPORTINGFILES_SEARCHPATTERN = nameof(IMPORTINGFILES_SEARCHPATTERN);
         public const string ROOTLOCATION = nameof(ROOTLOCATION);
     }
@@ -944,7 +944,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     }
     public static partial class Delimeter
     {
-        public static string ToCharArray(params object[] args) { return nameof(ToCharArray); }
+        public static char[] ToCharArray() { return nameof(ToCharArray).ToCharArray(); }
     }
     public static partial class ApplicationConstant
     {
@@ -1111,5 +1111,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     public static partial class Labels
     {
         public const string TaskName = nameof(TaskName);
+    }
+    /// <summary>The task-type names that TaskRunner.17 reads from the runner's _settings (placeholders as above).</summary>
+    public partial class TaskTypeNames
+    {
+        public string ImportDocuments => nameof(ImportDocuments);
+        public string Import => nameof(Import);
+        public string RepeatLastTask => nameof(RepeatLastTask);
+        public string Reimport => nameof(Reimport);
     }
 }

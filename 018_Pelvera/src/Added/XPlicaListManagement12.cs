@@ -205,6 +205,20 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         }
     }
 
+    // A business data (BDC) record the service finds for a field (the engines' GetPropertyID callers read these three).
+    [Serializable]
+    [XmlType(TypeName = "LobSystemDetails",
+        Namespace = "http://schemas.microsoft.com/sharepoint/soap/")]
+    public class LobSystemDetails
+    {
+        [XmlElement]
+        public string PropertyFieldName;
+        [XmlElement]
+        public string PropertyFieldKey;
+        [XmlElement]
+        public string EncodedPropertyFieldKey;
+    }
+
     [Serializable]
     [XmlType(TypeName = "AssociationType",
     Namespace = "http://schemas.microsoft.com/sharepoint/soap/")]

@@ -96,6 +96,12 @@ namespace Pelvera.DocKIT
             OnTaskRunnerStatusUpdate(status, sourceText, destinationText, 0, overallPercentageCompleted);
         }
 
+        // 010 TaskRunner.21 gives the counts as numbers.
+        public void OnTaskRunnerStatusUpdate(string status, int overallPercentageCompleted, string sourceText, string destinationText, int success, int errors, string ignored, int state)
+        {
+            OnTaskRunnerStatusUpdate(status, sourceText, destinationText, 0, overallPercentageCompleted);
+        }
+
         public void OnTaskRunnerStatusUpdate(string status, int overallPercentageCompleted, string sourceText, string destinationText, string success, string errors, string ignored, string totalSites, string processedSites, int state)
         {
             OnTaskRunnerStatusUpdate(status, sourceText, destinationText, 0, overallPercentageCompleted);

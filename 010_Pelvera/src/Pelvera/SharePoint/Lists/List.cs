@@ -226,6 +226,7 @@ namespace Pelvera.SharePoint.Lists
 
         /// <summary>The library's server-relative URL (of its root folder, without a trailing slash).</summary>
         public string ServerRelativeUrl => _list.RootFolder.ServerRelativeUrl.TrimEnd('/');
+        public string RootFolderServerRelativeUrl => ServerRelativeUrl;
 
         /// <summary>The library's URL relative to its web (no leading slash).</summary>
         public string SiteRelativeUrl => ServerRelativeUrl.Substring(_list.ParentWeb.ServerRelativeUrl.TrimEnd('/').Length).TrimStart('/');

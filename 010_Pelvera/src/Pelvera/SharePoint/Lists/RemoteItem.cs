@@ -18,8 +18,13 @@ namespace Pelvera.SharePoint.Lists
         /// <summary>The library's web (TaskRunner.Main: Site).</summary>
         public TargetWeb Site => List.Web;
 
-        /// <summary>The library (TaskRunner.23: GetStrategies).</summary>
+        /// <summary>The library (TaskRunner.23: GetStrategies; TaskRunner.4: GetListDetails).</summary>
         public List GetStrategies()
+        {
+            return List;
+        }
+
+        public List GetListDetails()
         {
             return List;
         }

@@ -43,7 +43,6 @@ using Pelvera.Windows.FileSystem;
 using Pelvera.XPlica.Exporting;
 using Pelvera.XPlica.Exporting.SOM;
 using Pelvera.XPlica.Exporting.WebUpload;
-using static Pelvera.XPlica.Exporting.SR.ImportExportWebUploadConstants;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {

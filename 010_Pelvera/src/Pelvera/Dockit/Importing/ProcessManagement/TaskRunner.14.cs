@@ -114,8 +114,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         {
                             activityLogData.Status = FileTransferStatusResult.LengthyFilenameSkippedMetadataImport;
                         }
-                        // The remark depends on network availability, so the same over-long URL
-                        // can produce different remarks on different runs.
+                        // The remark depends on whether the target is SharePoint Online.
                         if (spLibrary.MetadataReader.RequestManager.IsNetworkConnectionAvailable())
                         {
                             activityLogData.Remarks = FileTransferStatusResult.LengthyFilenameLimitedMetadataSystem;

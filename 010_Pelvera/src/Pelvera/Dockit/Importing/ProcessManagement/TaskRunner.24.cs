@@ -426,7 +426,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 foreach (DriveInfo currentDrive in DriveInfo.GetDrives())
                 {
                     string uncPath = string.Empty;
-                    if (TaskManager.GetUncRemotePath(currentDrive, out uncPath))
+                    if (TaskManager.GetUncRemotePath(currentDrive.Name, out uncPath))
                     {
                         _driveToUncList.Add(currentDrive.Name, uncPath);
                     }

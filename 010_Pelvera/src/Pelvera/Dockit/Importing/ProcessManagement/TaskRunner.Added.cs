@@ -18,6 +18,23 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 {
     public partial class TaskRunner
     {
+        /// <summary>The task-type names TaskRunner.17 compares the task's type with.</summary>
+        private readonly TaskTypeNames _settings = new TaskTypeNames();
+
+        /// <summary>A business data record found for a field's content, kept by the content (TaskRunner.28).</summary>
+        internal class LobIDCache
+        {
+            internal LobIDCache(string compiledValue, Pelvera.XPlica.Exporting.XPlicaListManagement12.LobSystemDetails details)
+            {
+                CompiledValue = compiledValue;
+                Details = details;
+            }
+
+            internal string CompiledValue { get; }
+
+            internal Pelvera.XPlica.Exporting.XPlicaListManagement12.LobSystemDetails Details { get; }
+        }
+
         #region Log captions of the run (TaskRunner.21)
         private const string PROCESS_MANAGER = nameof(PROCESS_MANAGER);
         private const string TASK_NAME_UC = nameof(TASK_NAME_UC);

@@ -46,8 +46,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// <summary>The metadata read for the item and the target folder it goes in.</summary>
         public System.Collections.Generic.Dictionary<string, object> Values { get; set; }
         public Pelvera.SharePoint.Lists.RemoteFolder ParentFolder { get; set; }
-        /// <summary>The source object (a file or folder of the source store); callers cast it to what they expect.</summary>
-        public object RemoteObject { get; set; }
+        /// <summary>The target item (file or folder) the step works on (TaskRunner.17, 22, 23, Main).</summary>
+        public Pelvera.SharePoint.Lists.RemoteItem RemoteObject { get; set; }
         public ActivityLogData Tracker { get; set; }
     }
 

@@ -125,6 +125,12 @@ namespace Pelvera.Dockit.Importing.Model.IO
             System.IO.Directory.Delete(path);
         }
 
+        // The runner's (TaskRunner.10) form with the recursive flag.
+        public static void Delete(string path, bool recursive)
+        {
+            System.IO.Directory.Delete(path, recursive);
+        }
+
         /// <summary>The folder's own name (its last segment): the name it gets at the destination.</summary>
         public static string GetDirectoryName(string path)
         {
