@@ -223,3 +223,4 @@ namespace Pelvera.Dockit.ModelLibrary.ModelObject { }
 namespace Pelvera.SharePoint.Importing.ImportingService { }
 namespace Pelvera.SharePoint.Remoting.Web { }
 namespace Pelvera.XPlica.Exporting.XPlicaListManagement12.Attribute { }
+namespace Pelvera.XPlica.Exporting.Metadata { }

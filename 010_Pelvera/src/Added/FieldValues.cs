@@ -9,7 +9,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     /// TaskRunner.ReviewApprovalSettings as TargetFileContentApprovalStatus; TaskRunner.23 reads its value as value; the
     /// project file points those names here): the field, the value for the library (and its second form: universal
     /// time or the user's identity), and what went wrong.</summary>
-    public class FieldValues
+    public partial class FieldValues
     {
         public string FieldName { get; set; } = string.Empty;
         public string FieldInternalName { get; set; } = string.Empty;

@@ -11,7 +11,7 @@ using Pelvera.Windows.Application.UI;
 namespace Pelvera.SharePoint.Remoting.RequestManagement
 {
     /// <summary>A connection to a target site that hands out its web and client contexts.</summary>
-    public class SPRequestManager : HttpRequestManager
+    public partial class SPRequestManager : HttpRequestManager
     {
         private string _webUrl;
 

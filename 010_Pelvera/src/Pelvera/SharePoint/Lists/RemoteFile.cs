@@ -9,7 +9,7 @@ using SP = Microsoft.SharePoint.Client;
 namespace Pelvera.SharePoint.Lists
 {
     /// <summary>A file of a target library; it need not exist yet.</summary>
-    public class RemoteFile : RemoteItem, IDisposable
+    public partial class RemoteFile : RemoteItem, IDisposable
     {
         private string _serverRelativeUrl;
         private SP.File _file;

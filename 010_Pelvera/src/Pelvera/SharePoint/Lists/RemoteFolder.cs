@@ -11,7 +11,7 @@ using SP = Microsoft.SharePoint.Client;
 namespace Pelvera.SharePoint.Lists
 {
     /// <summary>A folder of a target library (the library's root folder included).</summary>
-    public class RemoteFolder : RemoteItem, IDisposable
+    public partial class RemoteFolder : RemoteItem, IDisposable
     {
         private readonly string _serverRelativeUrl;
         private readonly Dictionary<string, string> _propertyValues = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);

@@ -5,7 +5,7 @@
 namespace Pelvera.SharePoint.Lists
 {
     /// <summary>A file or folder of a target library.</summary>
-    public abstract class RemoteItem
+    public abstract partial class RemoteItem
     {
         protected RemoteItem(List list)
         {

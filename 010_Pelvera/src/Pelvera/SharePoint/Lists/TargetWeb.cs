@@ -9,7 +9,7 @@ using SP = Microsoft.SharePoint.Client;
 namespace Pelvera.SharePoint.Lists
 {
     /// <summary>The destination web of an import task.</summary>
-    public class TargetWeb
+    public partial class TargetWeb
     {
         private readonly SPWeb _web;
         private SP.ClientContext _context;
