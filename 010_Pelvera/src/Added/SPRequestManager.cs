@@ -90,7 +90,6 @@ namespace Pelvera.SharePoint.Remoting.RequestManagement
         public SPVersionFamily GetVersionFamily() { return VersionFamily; }
         public SPVersion GetVersion() { return ServerVersion; }
         public ICredentials GetCredentials() { return Credentials; }
-        public WindowsAuthenticationType GetAuthenticationType() { return AuthenticationType; }
         public bool is2010Environment() { return VersionFamily == SPVersionFamily.SharePoint2010; }
 
         /// <summary>Stops the requests of a kind that are under way (listing a folder's items …).</summary>

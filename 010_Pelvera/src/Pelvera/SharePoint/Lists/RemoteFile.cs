@@ -232,7 +232,7 @@ namespace Pelvera.SharePoint.Lists
         }
 
         /// <summary>The file's URL relative to its web (as SPFileRelativeFullName).</summary>
-        public string RelativeUrl => SPFileRelativeFullName;
+        public override string RelativeUrl => SPFileRelativeFullName;
 
         public bool CheckOut()
         {

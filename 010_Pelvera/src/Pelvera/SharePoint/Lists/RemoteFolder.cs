@@ -34,7 +34,7 @@ namespace Pelvera.SharePoint.Lists
         public string ServerRelativeUrl => _serverRelativeUrl;
 
         /// <summary>The folder's URL relative to its web, without a leading slash ("Docs/F1").</summary>
-        public string RelativeUrl => _serverRelativeUrl.Substring(List.WebServerRelativeUrl.Length).Trim('/');
+        public override string RelativeUrl => _serverRelativeUrl.Substring(List.WebServerRelativeUrl.Length).Trim('/');
 
         public string Name => _serverRelativeUrl.Substring(_serverRelativeUrl.LastIndexOf('/') + 1);
 

@@ -158,9 +158,16 @@ namespace Pelvera.SharePoint.Lists
             return GetSystemUserIDFromName(userName, queryType, ref userIdentity);
         }
 
+        /// <summary>The same lookup under the markers its caller (TaskRunner.9's IsUserOrGroupExist) tells failures by:
+        /// Resources.NOTEXIST for a name the site cannot resolve, Resources.UNKNOWNERROR for any other failure.</summary>
         public string GetUserIdentity(string userName, UserIDQueryType queryType, ref string assignedUserName)
         {
-            return GetSystemUserIDFromName(userName, queryType, ref assignedUserName);
+            string userId = GetSystemUserIDFromName(userName, queryType, ref assignedUserName);
+            if (userId == Pelvera.Dockit.Importing.ProcessManagement.SystemUserIDMessageTypes.ValueResolutionError)
+                return Pelvera.Dockit.Importing.Resources.NOTEXIST;
+            if (userId == Pelvera.Dockit.Importing.ProcessManagement.SystemUserIDMessageTypes.GeneralError)
+                return Pelvera.Dockit.Importing.Resources.UNKNOWNERROR;
+            return userId;
         }
 
         public string GetSPUserAndUpdateLDAPUser(string userName, UserIDQueryType queryType, ref string assignedUserName)

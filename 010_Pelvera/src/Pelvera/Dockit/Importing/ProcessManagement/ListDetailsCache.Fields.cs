@@ -10,7 +10,20 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     // the first commit does not hold), typed from those uses.
     public partial class ListDetailsCache
     {
-        List _list;
+        List _library;
+
+        // The library whose details these are; set by the constructor, it tells the library's fields which of them the
+        // task maps (ListField.IsMapped, which TaskLibrariesManager records).
+        List _list
+        {
+            get { return _library; }
+            set
+            {
+                _library = value;
+                if (value != null)
+                    value.DetailsCache = this;
+            }
+        }
         Dictionary<DataColumn, ListField> _validExternalColumns;
         Dictionary<MappingColumns, ListField> _validSpecificColumns;
         Dictionary<MappingColumns, ListField> _validMetadataColumns;

@@ -772,12 +772,12 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     if (mdObj.IsSharePointMetadataObject()) // SharePoint doucemnt
                     {
                         // The imported-items lookup uses the source path together with the file
-                        // path as its key. Column 1 of the found row gives the stored value as
+                        // path as its key. Column 2 of the found row (the imported date) gives the stored value as
                         // text.
                         DataRow drow = _tableImportedItems.Rows.Find(new object[] { mdObj.SourcePath(), sourceFilePath });
                         if (drow != null)
                         {
-                            modificationConditionString = drow[1].ToString();
+                            modificationConditionString = drow[2].ToString();
                         }
                         else
                         {
@@ -825,7 +825,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         DataRow drow = _tableImportedItems.Rows.Find(new object[] { mdObj.SourcePath(), sourceFilePath });
                         if (drow != null)
                         {
-                            modificationConditionString = drow[1].ToString();
+                            modificationConditionString = drow[2].ToString();
                         }
                         else
                         {

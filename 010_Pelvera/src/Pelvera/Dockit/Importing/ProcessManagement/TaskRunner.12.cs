@@ -102,11 +102,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         // throws.
                         lFoundRow = _tableImportedItems.Rows.Find(new object[] { ofolder.destinationItemPath, SourcefolderPath });
 
-                        // Column 1 of the imported-items row holds the last recorded date; unlike
+                        // Column 2 of the imported-items row holds the last recorded date; unlike
                         // the branch above, it goes into the query as text without the extra
                         // second or reformatting.
                         if (lFoundRow != null)
-                            sLastModified = lFoundRow[1].ToString();
+                            sLastModified = lFoundRow[2].ToString();
                         else
                             sLastModified = DateTime.MinValue.ToString();
                     }
@@ -149,7 +149,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 // Import Since Last Imported Created Date Condition
                 if (_queryString.Contains(_txt_ImportSinceLastImportedCreatedDate))
                 {
-                    // It reads column 1 of the imported-items row, the same column used for the
+                    // It reads column 2 of the imported-items row, the same column used for the
                     // last-modified branch.
                     _isQualifiedForLastImport = true;
                     DataRow lFoundRow = null;
@@ -160,7 +160,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         lFoundRow = _tableImportedItems.Rows.Find(new object[] { ofolder.destinationItemPath, SourcefolderPath });
 
                         if (lFoundRow != null)
-                            sLastCreated = lFoundRow[1].ToString();
+                            sLastCreated = lFoundRow[2].ToString();
                         else
                             sLastCreated = DateTime.MinValue.ToString();
                     }
@@ -701,7 +701,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 // the list root server-relative URL is prefixed to the part after the root folder
                 // URL. A path shorter than the prefix throws, and an empty string is returned.
                 if (string.Equals(list.BaseType, _str_DocumentLibrary, StringComparison.InvariantCultureIgnoreCase))
-                    destinationWithoutSiteRelativePath = destinationPath.Substring(list._oweb.Url.Length);
+                    destinationWithoutSiteRelativePath = destinationPath.Substring(list.Web.Url.Length);
                 else
                     destinationWithoutSiteRelativePath = list.RootFolderServerRelativeUrl + destinationPath.Substring(list.RootFolder.Url.Length);
 

@@ -722,7 +722,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         {
                             if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
                             {
-                                int maxFileLimit = _x64updater.MaximumFileUploadLimit;
+                                int maxFileLimit = _x64updater.MaximumFileUploadLimit();
                                 // The limit read before any change is kept in _actualUploadLimit
                                 // so it can be restored later.
                                 _actualUploadLimit = maxFileLimit;
@@ -812,7 +812,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     // Skip is honoured only when incremental migration is off, because incremental
                     // mode has already decided the outcome from dates. It applies only when the
                     // file already exists at the destination.
-                    if (_fileOption == ExistingFileSettingsOptions.Skip
+                    if (_fileOption == ExistingFileSettingsOptions.DontOverwrite
                         && !_taskSettings.IncrementalMigrationDetails.PerformIncrementalMigration
                         && spFileUpload.Exists)
                     {

@@ -29,7 +29,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         private Dictionary<string, ListDetailsCache> _runnerListDetails = new Dictionary<string, ListDetailsCache>();
         private DataTable _folderMetadataRuleTable;
         private TaskSettings _taskSettings;
-        private StsProvider _provider = null;
+        private StsProvider _provider = StsProvider.Default;
         private XPlica.Exporting.SOM.SPMetadataRemoteUpdater _x64updater = null;
         private bool _createTopLevelFolder = true;
         private FolderTraversalOption _folderOption = FolderTraversalOption.TopFolderOnly;
@@ -538,7 +538,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                             _x64updater.Dispose();
                                             _x64updater = null;
                                         }
-                                        Pelvera.XPlica.Exporting.SiteContext siteContext = new Pelvera.XPlica.Exporting.SiteContext(_credential, GetRequestParity(),
+                                        SPRequestManager siteContext = new SPRequestManager(_credential, GetRequestParity(),
                                            _taskSettings.Site.Authentication, _provider, null, _taskType.StartsWith(XPlica.Exporting.StringResource.LocalQuickImport) || _taskType.StartsWith(XPlica.Exporting.StringResource.CloudQuickImport));
                                         siteContext.ProxyInfo(_container);
                                         _x64updater = new SPMetadataRemoteUpdater(strListId, "", siteContext, null);
@@ -546,7 +546,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                                     if (_x64updater != null)
                                     {
-                                        destinationPath = _x64updater.FindUrlsById(strListId, strItemId);
+                                        destinationPath = _x64updater.FindUrlsById(strListId, strItemId).FirstOrDefault();
                                         // An empty result is only logged. The destination then
                                         // stays empty for this row.
                                         if (string.IsNullOrEmpty(destinationPath))

@@ -105,7 +105,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     string uploadFileName = string.Empty;
                     string itemUrl = string.Empty;
                     double fileSize = 0;
-                    RemoteObjects.RemoteDocument docLib = null;
+                    RemoteObjects.RemoteFile docLib = null;
                     //Copy file to share point site
 
                     #region "Check System file"

@@ -527,7 +527,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         // A failed destination move downgrades even a completed run to
                         // Failed. The original status is logged first so that it
                         // is not lost.
-                        if (result == MoveProcessResult.DestinationMoveFailed)
+                        if (result == MoveProcessResult.Incomplete)
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(CommonLibrary.Text.ERROR_LOG_CAPTION, CommonLibrary.Text.TASK_RESULT_UC, "MoveProcess failed,Actual task status was ", returnValue.ToString());
                             returnValue = RunTaskResult.Failed;                            

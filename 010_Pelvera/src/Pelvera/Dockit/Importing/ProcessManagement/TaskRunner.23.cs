@@ -260,7 +260,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 {
                                     // For read-blocked failures, the remarks name the lock holder
                                     // when the list reports one.
-                                    string lockedBy = myStrategies.LockedBy();
+                                    string lockedBy = myClientFile.LockedBy();
                                     myLog.Result = ErrorID.ReadFailed.ToInt32();
 
                                     if (!string.IsNullOrEmpty(lockedBy))
@@ -572,7 +572,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             ClientFolder remFolder = null;
             DestinationList myList = null;
             ActivityLogData myActivityLog = null;
-            ItemDetails.MetadataProcess[] myActions = null;
+            FieldValues[] myActions = null;
 
             try
             {

@@ -142,7 +142,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             // returns one.
                             if (userID == SystemUserIDMessageTypes.GeneralError || userID == SystemUserIDMessageTypes.ValueResolutionError)
                             {
-                                if (_mappingSettings.MetadataSettings.AlternateFileCreatedByType == AlternatevlaueType.atConstant)
+                                if (_mappingSettings.MetadataSettings.AlternateFileCreatedByType == AlternatevlaueType.SharePointDefault)
                                 {
                                     propertyValue = ValueConstants.SP_USE_DEFAULTUSER + _userName + ValueConstants.SP_INSTEAD;
                                     throwValueToAlternate = true;
@@ -301,7 +301,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             // an error code.
                             if (userID == SystemUserIDMessageTypes.GeneralError || userID == SystemUserIDMessageTypes.ValueResolutionError)
                             {
-                                if (_mappingSettings.MetadataSettings.AlternateFileModifiedByType == AlternatevlaueType.atConstant)
+                                if (_mappingSettings.MetadataSettings.AlternateFileModifiedByType == AlternatevlaueType.SharePointDefault)
                                 {
                                     propertyValue = ValueConstants.SP_USE_DEFAULTUSER + _userName + ValueConstants.SP_INSTANCE;
                                     throwValueToAlternate = true;

@@ -581,7 +581,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 // For the current-user alternate, only the message is set. The ID
                                 // is left unresolved, so the mapping lookup below still runs and
                                 // can overwrite the message.
-                                if (_mappingSettings.MetadataSettings.AlternateFolderCreatedByType == AlternatevlaueType.CurrentUser)
+                                if (_mappingSettings.MetadataSettings.AlternateFolderCreatedByType == AlternatevlaueType.SharePointDefault)
                                 {
                                     sWarningOrError = Constants.ALTERNATEVALUE + _userName + Constants.COLUMNUSED;
                                     isWarning = true;
@@ -749,7 +749,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 // The choice between the current-user alternate and an explicit
                                 // alternate login is read from the Created By alternate type
                                 // setting. The login itself comes from the Modified By alternate.
-                                if (_mappingSettings.MetadataSettings.AlternateFolderCreatedByType == AlternatevlaueType.CurrentUser)
+                                if (_mappingSettings.MetadataSettings.AlternateFolderCreatedByType == AlternatevlaueType.SharePointDefault)
                                 {
                                     sWarningOrError = Constants.ALTERNATEVALUE + _userName + Constants.MODIFIEDBYCOLUMNUSED;
                                     isWarning = true;

@@ -190,13 +190,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                     // option is False and the size exceeds the limit. For example,
                                     // with a 50 limit, a size of 60 is unbuffered and a size of 40
                                     // is buffered.
-                                    if (_bufferingOption == TaskBufferingOptions.AsPerGlobalSettings)
+                                    if (_bufferingOption == TaskBufferingOptions.NotConfigured)
                                     {
-                                        if ((_productglobalSettings.BufferingOption == ProductGlobalSettings.BufferingOptions.Force))
+                                        if ((_productglobalSettings.BufferingOption == ProductGlobalSettings.BufferingOptions.Enabled))
                                         {
                                             _bypassBuffering = true;
                                         }
-                                        else if ((_productglobalSettings.BufferingOption == ProductGlobalSettings.BufferingOptions.Never))
+                                        else if ((_productglobalSettings.BufferingOption == ProductGlobalSettings.BufferingOptions.Disabled))
                                         {
                                             _bypassBuffering = false;
                                         }
@@ -798,7 +798,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     try
                     {
                         AddImportedItems(_curFile.SPFileRelativeFullName, _srcFilePath, _activityData.ActivtyDate, _taskHistoryPath);
-                        IncrementFileImported(_curProgress, _curList.Id, _totalSize);
+                        IncrementFileImported(_curProgress, _curList.ServerRelativeUrl, _totalSize);
                         UpdateRunnerUI(Resources.Migrating, 0, UIUpdateState.Migration);
                         try
                         {
@@ -895,7 +895,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             _activityData.Status = Resources.FileFailed;
                         }
                     }
-                    IncrementFileError(_curProgress, _curList.Id, _totalSize);
+                    IncrementFileError(_curProgress, _curList.ServerRelativeUrl, _totalSize);
 
                     #endregion
 

@@ -43,7 +43,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
              string _infoMessage = string.Empty;
              string _sourcePath = sourceFilePath;
              File _targetFile =targetFile;
-             SPVersionFamily _spversionfamily = SPVersionFamily.NotDetermined;
+             SPVersionFamily _spversionfamily = SPVersionFamily.Unknown;
              
              ActivityLogData _activityLogData = new ActivityLogData();
              _activityLogData.SourcePath = _sourcePath;
@@ -80,11 +80,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                              // check is made on this path.
                              if (_bufferingOption == TaskBufferingOptions.NotConfigured)
                              {
-                                 if (_productglobalSettings.BufferingOption == ProductGlobalSettings.BufferingOptions.RuleBasedOnFileSize)
+                                 if (_productglobalSettings.BufferingOption == ProductGlobalSettings.BufferingOptions.ConditionalEnabled)
                                  {
                                      bufferingAllowed = true;
                                  }
-                                 else if (_productglobalSettings.BufferingOption == ProductGlobalSettings.BufferingOptions.DoNotUse)
+                                 else if (_productglobalSettings.BufferingOption == ProductGlobalSettings.BufferingOptions.Disabled)
                                  {
                                      bufferingAllowed = false;
                                  }
@@ -757,22 +757,22 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     if (_mappingSettings != null)
                     {
                         SPMetadataUpdateDetails _updateParams = new SPMetadataUpdateDetails();
-                        _updateParams.UpdateType = SPMetadataUpdateType.CreatedModifiedAndSystemUser;
+                        _updateParams.UpdateType = SPMetadataUpdateType.UpdateSystemUsers;
                         // With neither CreatedBy nor ModifiedBy import switched on, this falls
                         // through to ModifiedBy, so some system user field is always updated once
                         // this point is reached.
                         if (_mappingSettings.MetadataSettings.ImportFileCreatedBy &&
                             _mappingSettings.MetadataSettings.ImportFileModifiedBy)
                         {
-                            _updateParams.SystemUserUpdateType = SPSystemUserUpdateType.CreatedByModifiedBy;
+                            _updateParams.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy | SPSystemUserUpdateType.UpdateLastModifiedBy;
                         }
                         else if (_mappingSettings.MetadataSettings.ImportFileCreatedBy)
                         {
-                            _updateParams.SystemUserUpdateType = SPSystemUserUpdateType.CreatedBy;
+                            _updateParams.SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy;
                         }
                         else
                         {
-                            _updateParams.SystemUserUpdateType = SPSystemUserUpdateType.ModifiedBy;
+                            _updateParams.SystemUserUpdateType = SPSystemUserUpdateType.UpdateLastModifiedBy;
                         }
 
                         // Both ids are always sent. SystemUserUpdateType decides which of them the
@@ -780,7 +780,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         _updateParams.CreatedBy = fileCreatedById;
                         _updateParams.ModifiedBy = fileModifiedById;
 
-                        _x64updater.UpdateSystemMetadata(file.Path, _updateParams, _x64updater.X64Updater12);
+                        _x64updater.UpdateSystemMetadata(file.Path, _updateParams);
                     }
                 }
             }

@@ -810,7 +810,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         }
 
                         // New files are always assigned. An existing file is assigned only when
-                        // RetainExisting is chosen.
+                        // Merge (retain the existing permissions) is chosen.
                         if (isFileTask)
                         {
                             if (_isNewFolderCreated)
@@ -820,7 +820,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             else
                             {
                                 #region Existing behaviour
-                                if (_taskSettings.PermissionsMappingOptions.PermissionsExistingOptions == PermissionsOption.RetainExisting)
+                                if (_taskSettings.PermissionsMappingOptions.PermissionsExistingOptions == PermissionsExistingOptions.Merge)
                                 {
                                     GetNTFSPermissionsAndAssign(fileDetails, sourcepath, listOfMappedPermissions, ref assignPermissions);
                                 }
@@ -834,7 +834,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             if (_isFileAlreadyExist && _fileOption == ExistingFileSettingsOptions.CreateNewVersion)
                             {
                                 #region Existing behaviour
-                                if (_taskSettings.PermissionsMappingOptions.PermissionsExistingOptions == PermissionsOption.RetainExisting)
+                                if (_taskSettings.PermissionsMappingOptions.PermissionsExistingOptions == PermissionsExistingOptions.Merge)
                                 {
                                     GetNTFSPermissionsAndAssign(folderDetails, sourcepath, listOfMappedPermissions, ref assignPermissions);
                                 }
@@ -871,7 +871,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             try
             {
                 bool isNewFile = false;
-                Model.Remote.ConnectionInformation oConnectionDetails = null;
+                BaseFS oConnectionDetails = null;
                 string fullPath = string.Empty;
                 Microsoft.SharePoint.Client.ClientContext clientContext = null;
                 List<MappingPermissions> listOfPermissions = null;

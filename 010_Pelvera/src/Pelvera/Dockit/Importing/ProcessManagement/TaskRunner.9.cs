@@ -72,11 +72,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 BaseFS srcBaseFs = null;
                 string listFileFullUrlOrPath = string.Empty;
                 ClientContext siteContext = null;
-                List<Pelvera.DMS.Controls.MappingPermissions> mappingPermissions = null;
+                List<Pelvera.DocKIT.Controls.MappingPermissions> mappingPermissions = null;
                 Dictionary<Principal, RoleDefinitionBindingCollection> targetUsersAndRoles = null;
                 ListItem item = null;
 
-                mappingPermissions = new List<Pelvera.DMS.Controls.MappingPermissions>();
+                mappingPermissions = new List<Pelvera.DocKIT.Controls.MappingPermissions>();
                 targetUsersAndRoles = new Dictionary<Principal, RoleDefinitionBindingCollection>();
                 listFileFullUrlOrPath = folder.RelativeUrl;
                 siteContext = folder.GetOwnerSiteOrWeb().RequestManager.AddSiteUrl(folder.GetOwnerSiteOrWeb().GetConnectingSiteURLFromAdapterTree());
@@ -129,7 +129,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 string sharePermission = string.Empty;
                                 sharePermissions.TryGetValue(source.ToLower(), out sharePermission);
 
-                                foreach (Pelvera.DMS.Controls.MappingPermissions item2 in mappingPermissions)
+                                foreach (Pelvera.DocKIT.Controls.MappingPermissions item2 in mappingPermissions)
                                 {
                                     // Dependent mapping widens what a role brings in. Without it,
                                     // Owner takes only the Owner and RequestorObject mappings.
@@ -236,10 +236,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 List oList = item.ParentList;
                 ClientContext ctx = item.Context as ClientContext;
 
-                // The assignment option overrides the chosen level: Separate forces Item and
+                // The assignment option overrides the chosen level: RespectiveLevels forces Item and
                 // Consolidate forces Folder. This writes to the shared task settings, so the
                 // change lasts for later calls too.
-                if (_taskSettings.PermissionsMappingOptions.AssignmentOption == AssignmentOption.Separate)
+                if (_taskSettings.PermissionsMappingOptions.AssignmentOption == AssignmentOption.RespectiveLevels)
                 {
                     _taskSettings.PermissionsMappingOptions.LevelofAssignment = LevelofAssignment.Item;
                 }
@@ -355,7 +355,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             int groupId = -1;
             try
             {
-                BaseContainer group = web.GetGroup(groupName, false);
+                var group = web.GetGroup(groupName, false);
                 if (group != null)
                 {
                     // A group ID that cannot be parsed leaves id at -1 while still reporting the
@@ -455,10 +455,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
             context.Load(principal);
 
-            // With GrantUserPermissions set to None, no rights check is made and the method
+            // With GrantUserPermissions set to Always, no rights check is made and the method
             // returns true once the principal object is built. The principal is then loaded by the
             // caller's next ExecuteQuery.
-            if (_taskSettings.PermissionsMappingOptions.GrantUserPermissions != GrantUserPermissionsOptions.None)
+            if (_taskSettings.PermissionsMappingOptions.GrantUserPermissions != GrantPermissionsOption.Always)
             {
                 // These results are cached per name for the whole run. A name resolved once is
                 // never checked again, and a failed name is logged only once.

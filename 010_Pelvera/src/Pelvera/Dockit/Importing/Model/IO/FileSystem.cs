@@ -9,7 +9,7 @@ namespace Pelvera.Dockit.Importing.Model.IO
     /// File helpers of the importer model (counting and sizing a source for the inventory); missing from the
     /// first commit, written from their callers (ItemsToImport).
     /// </summary>
-    public static class File
+    public static partial class File
     {
         /// <summary>
         /// The files under a folder, with their total size in bytes.

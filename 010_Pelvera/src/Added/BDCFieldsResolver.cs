@@ -1,0 +1,44 @@
+// The client of the site's external-data resolve web service (/_vti_bin/BDCFieldsResolver.asmx; missing from the first
+// commit beside its ResolveStatus and ResolveCompletedEventHandler), written from its callers (TaskRunner.2 Resolve;
+// the other versions' BdcFields/Attribute.cs and DocumentImport/ImportTask.cs call it the same way): Resolve finds the
+// entity instance of an external system whose column holds a value and answers how it matched and the instance's
+// identifier. The stand-in server in stubs/ serves no such endpoint: there the call fails and the callers log it and
+// go on without the value.
+using System.Web.Services;
+using System.Web.Services.Description;
+using System.Web.Services.Protocols;
+using System.Xml.Serialization;
+
+namespace Pelvera.Dockit.Importing.BdcResolveManagement
+{
+    [WebServiceBinding(Name = "BDCFieldsResolverSoap", Namespace = BDCFieldsResolver.Ns)]
+    public class BDCFieldsResolver : SoapHttpClientProtocol
+    {
+        internal const string Ns = "http://microsoft.com/webservices/SharePointPortalServer/BDCClientWS/";
+
+        /// <param name="systemInstance">The external system instance (the field's entity namespace).</param>
+        /// <param name="entityName">The entity.</param>
+        /// <param name="value">The value to look for.</param>
+        /// <param name="fieldName">The entity's column to look in.</param>
+        [SoapDocumentMethod(Ns + "Resolve", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public ResolveResult Resolve(string systemInstance, string entityName, string value, string fieldName)
+        {
+            return (ResolveResult)Invoke("Resolve", new object[] { systemInstance, entityName, value, fieldName })[0];
+        }
+    }
+
+    /// <summary>How a value matched (ResolveStatus) and the identifier of the instance it matched.</summary>
+    [XmlType(Namespace = BDCFieldsResolver.Ns)]
+    public class ResolveResult
+    {
+        public ResolveStatus Status { get; set; }
+
+        public ResolveIdentifier Identifier { get; set; }
+    }
+
+    [XmlType(Namespace = BDCFieldsResolver.Ns)]
+    public class ResolveIdentifier
+    {
+        public string Value { get; set; }
+    }
+}
