@@ -10,9 +10,10 @@ using StringTable = ListExport.StringTable;
 namespace ListExporter.Tests
 {
     /// <summary>
-    /// Job 2: a list's items exported with a CAML filter rule. The task's item rules are turned into the CAML
-    /// query by the exporter's rule builder against the list's own columns (read through the remote object
-    /// model), and the query is run on the list.
+    /// Job 2, its rule builder: the task's item rules are turned into a CAML condition by the exporter's rule
+    /// builder against the list's own columns (read through the remote object model). The engine itself does not
+    /// apply the filter here (README): the query it builds is wrapped in hidden strings, and no file starts its
+    /// item requests; the test runs the builder's condition on the list itself.
     /// </summary>
     public class FilterRuleTests : IClassFixture<StandInSite>
     {

@@ -104,6 +104,41 @@ namespace ListExporter.Tests
         }
 
         [Fact]
+        public void LibraryDocument_VersionRowIsWrittenToTheCsvMetadataFile()
+        {
+            SPList library = OpenLibrary();
+            SPFile document = null;
+            foreach (SPFile file in library.Root.Files) document = file;
+            var settings = new TaskSettings();
+            settings.FileOptions.ExportPhysicalFile = false;
+            settings.FileOptions.VersionType = Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.AllVersions;
+            settings.FileOptions.VersionFolderName = "versions";
+            settings.Metadata.CreateMetadataFile = true;
+            settings.Metadata.MetadataFileFormat = MetadataOptions.MetadataFileType.CSV;
+            settings.Metadata.MetadataFileExportPath = output;
+            Directory.CreateDirectory(output);
+            ListExport.ListExporter exporter = CreateExporter(settings, library);
+            exporter.PrepareOutputFolders();
+            exporter.EnsureTemplateLoaded();
+            Set(exporter, "isReady", true);
+
+            // The first item row opens the metadata file (ExportMetadata) and writes its header.
+            exporter.ExportItem(output, document.Name, 1, new __n9571a7e38acef1757c493517.DocumentRecord(document), Guid.Empty, "");
+            exporter.__n62b29913badc1e235d352426();
+
+            string[] lines = File.ReadAllLines(Assert.Single(Directory.GetFiles(output, "*.csv")));
+            string separator = System.Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator;
+            string[] header = lines[0].Split(new[] { separator }, StringSplitOptions.None);
+            Assert.Contains("Title", header);
+            Assert.Contains("Modified", header);
+            // The earlier version's row (the current version's label is read under a hidden key): the document's
+            // url in the first column, one cell per header.
+            string[] row = lines[1].Split(new[] { separator }, StringSplitOptions.None);
+            Assert.Equal("/sites/test/" + StandInSite.LibraryTitle + "/readme.txt", row[0]);
+            Assert.Equal(header.Length, row.Length);
+        }
+
+        [Fact]
         public void LibraryDocument_EarlierVersionIsWrittenToTheVersionFolder()
         {
             SPList library = OpenLibrary();

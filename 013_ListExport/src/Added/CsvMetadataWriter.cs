@@ -88,12 +88,16 @@ namespace ListExport
             }
         }
 
-        /// <summary>Starts a line with the row's values, one per header.</summary>
+        /// <summary>
+        /// Starts a line with the values of the exporter's own headers; the list's columns follow, one WriteText
+        /// each, as the exporter's item rows write them.
+        /// </summary>
         internal override void WriteFooter()
         {
             line.Clear();
             foreach (FieldSpec header in UsedHeaders)
             {
+                if (IncludedColumnNames.Contains(header.Key)) continue;
                 object value = ValueOverrides[header.Key];
                 WriteText(value != null ? value.ToString() : string.Empty);
             }

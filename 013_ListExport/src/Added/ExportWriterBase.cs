@@ -233,7 +233,8 @@ namespace ListExport
         // exporter's own, the row's start with those fields, one value per column, the row's end.
         public void AddField(string header, object value)
         {
-            SetValue(header, value);
+            // A field whose header the task left out of the file (null) has no column to go in.
+            if (header != null) SetValue(header, value);
         }
 
         /// <summary>True while the file takes rows (it was opened).</summary>

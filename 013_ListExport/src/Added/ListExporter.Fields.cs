@@ -17,18 +17,20 @@ namespace ListExport
         private bool _abTask;
         private DataTable _AttrListTable;
         private bool _bTransform;
-        private string _CLM_APPROVALSTATUSEXTS;
-        private string _CLM_APPROVALSTATUSVAL;
-        private string _CLM_APPROVEDBY;
-        private string _CLM_DOCIDVAL;
-        private string _CLM_DOCREF;
-        private string _CLM_FOLDERCOLSVAL;
-        private string _CLM_FOLDERQRY;
-        private string _CLM_FOLDERVALPOL;
-        private string _CLM_MODIFIEDBY;
-        private string _CLM_PINH;
-        private string _CLM_UINC;
-        private string _CLM_WEBURLVAL;
+        // The metadata file's own headers (added by WriteHeaders) under the names the item rows fill them by, in the
+        // same order; null where the task leaves the header out.
+        private string _CLM_APPROVALSTATUSEXTS { get { return modifiedColumn == null ? null : modifiedColumn.Key; } }
+        private string _CLM_APPROVALSTATUSVAL { get { return createdColumn == null ? null : createdColumn.Key; } }
+        private string _CLM_APPROVEDBY { get { return createdByColumn == null ? null : createdByColumn.Key; } }
+        private string _CLM_DOCIDVAL { get { return documentColumn == null ? null : documentColumn.Key; } }
+        private string _CLM_DOCREF { get { return physicalFileColumn == null ? null : physicalFileColumn.Key; } }
+        private string _CLM_FOLDERCOLSVAL { get { return physicalFileDetailColumn == null ? null : physicalFileDetailColumn.Key; } }
+        private string _CLM_FOLDERQRY { get { return secondDetailColumn == null ? null : secondDetailColumn.Key; } }
+        private string _CLM_FOLDERVALPOL { get { return firstDetailColumn == null ? null : firstDetailColumn.Key; } }
+        private string _CLM_MODIFIEDBY { get { return modifiedByColumn == null ? null : modifiedByColumn.Key; } }
+        private string _CLM_PINH { get { return inheritedPermissionColumn == null ? null : inheritedPermissionColumn.Key; } }
+        private string _CLM_UINC { get { return permissionColumn == null ? null : permissionColumn.Key; } }
+        private string _CLM_WEBURLVAL { get { return statusColumn == null ? null : statusColumn.Key; } }
         private int _cntErrors;
         private ICredentials _credentials;
         private string _curTaskName;
@@ -134,9 +136,11 @@ namespace ListExport
         private int boo;
         private int bWxRE;
         private Hashtable columntypecollection;
-        private Hashtable columnValues;
+        /// <summary>The column values of the metadata row (_metaDataHashTable, set up by ExportMetadata) under the name the row steps fill and read them by.</summary>
+        private Hashtable columnValues { get { return _metaDataHashTable; } set { _metaDataHashTable = value; } }
         private StringBuilder completeErrorReport;
-        private string contentTypeId;
+        /// <summary>The content type id of the folder being exported (tempPath, cleared by the constructor) under the name ExportItem reads it by.</summary>
+        private string contentTypeId { get { return tempPath; } set { tempPath = value; } }
         private string createdBy;
         private FieldSpec createdByColumn;
         private FieldSpec createdColumn;
@@ -198,7 +202,8 @@ namespace ListExport
         private TaskSettings ExportSettings { get { return _taskoptions; } set { _taskoptions = value; } }
         private string exportSourceType;
         private DateTime exportStartTime;
-        private ExportWriterBase exportWriter;
+        /// <summary>The metadata file's writer (_exportedFile) under the name the view loop closes it by.</summary>
+        private ExportWriterBase exportWriter { get { return _exportedFile; } set { _exportedFile = value; } }
         private string extraInfo;
         private ExportResult fe;
         private string fileAction;
@@ -278,7 +283,8 @@ namespace ListExport
         private string metadatafolderpath;
         private DataRow metadataRow;
         private DataTable metadataTable;
-        private ExportWriterBase metadataWriter;
+        /// <summary>The metadata file's writer (_exportedFile, opened by ExportMetadata) under the name the header and row steps write by.</summary>
+        private ExportWriterBase metadataWriter { get { return _exportedFile; } set { _exportedFile = value; } }
         private string modifiedBy;
         private FieldSpec modifiedByColumn;
         private FieldSpec modifiedColumn;
@@ -582,7 +588,8 @@ namespace ListExport
     {
         private string assetFile;
         private int assetFileCount;
-        private string clImz;
+        /// <summary>The item/folder CAML filter (filterQuery, built by ApplyFilterRules) under the name the item handlers read it by.</summary>
+        private string clImz { get { return filterQuery; } set { filterQuery = value; } }
         private int fileCollection;
         private __n9571a7e38acef1757c493517.__n456d25e4a4fa10c95adecd8b filterProperties;
         private string gc;
@@ -639,7 +646,8 @@ namespace ListExport
         private DataTable hf;
         private string QHQfc;
         private DataTable searchResultTable;
-        private TaskSettings Settings;
+        /// <summary>The task's settings (_taskoptions) under the name the file writers and requests read them by.</summary>
+        private TaskSettings Settings { get { return _taskoptions; } set { _taskoptions = value; } }
         private App.Core.EventPublisher TaskRunnerEventSource;
         private string tempPath;
         private DataTable XDP31;
