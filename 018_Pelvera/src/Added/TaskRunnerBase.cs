@@ -40,5 +40,29 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             this.sourceCookieContainer = sourceContainer;
             this.destinationCookieContainer = destinationContainer;
         }
+
+        // The steps of an export run, which the runner overrides (TaskRunnerCore .42: Initialize, PrepareExportProcess;
+        // .43: BeginExportProcess; .44: ExportProcess; .55: EndExportProcess). A runner that overrides none exports nothing.
+        internal virtual void Initialize()
+        {
+        }
+
+        internal virtual bool PrepareExportProcess()
+        {
+            return false;
+        }
+
+        internal virtual bool BeginExportProcess()
+        {
+            return false;
+        }
+
+        internal virtual void ExportProcess()
+        {
+        }
+
+        internal virtual void EndExportProcess()
+        {
+        }
     }
 }

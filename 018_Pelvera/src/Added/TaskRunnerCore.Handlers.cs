@@ -73,6 +73,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             private TaskRunnerCore _runnerCore;
             private bool _doesListCreatedByXPlica;
             private int _itemIndex;
+
+            // The where part the default export controller queries the folders with (GenericRequestHandler sets it
+            // from the handler): the task's export query, as ItemExportHandler.GetQueryString hands it on where it
+            // has no query of its own; empty until the handler is prepared.
+            public string GetQueryString()
+            {
+                return _runnerCore == null || _runnerCore._exportQuery == null ? string.Empty : _runnerCore._exportQuery;
+            }
         }
     }
 }

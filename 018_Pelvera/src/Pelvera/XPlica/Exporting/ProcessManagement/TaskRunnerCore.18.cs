@@ -25,6 +25,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     using Pelvera.XPlica.Core.Writer;
     using Pelvera.XPlica.Exporting.Model;
     using Pelvera.XPlica.Exporting.SOM;
+    using Web = Pelvera.SharePoint.Remoting.SPWeb;
+    using List = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
 
     /// <summary>
     /// 

@@ -5,7 +5,7 @@ using System.Web;
 using Pelvera.DMS;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.XPlica.Exporting.Model;
-using Pelvera.XPlica.Exporting.Model.FileOptions;
+using static Pelvera.XPlica.Exporting.Model.FileOptions;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using Pelvera.XPlica.Exporting.SOM;
 using Pelvera.Windows.Application.Text;
@@ -31,7 +31,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		/// <summary>
 		/// Associate an instance of Updater to get the metadata details
 		/// </summary>
-		private void AssociateUpdater(XPlicaListManagement9.ListsService destinationWeb, SharePointEnvironment targetEnvironment)
+		private void AssociateUpdater(SPWeb destinationWeb, SharePointEnvironment targetEnvironment)
 		{
 			try
 			{
@@ -442,7 +442,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		/// <param name="field"></param>
 		/// <param name="value"></param>
 		/// <param name="compiledValue"></param>
-		internal string SetMetadataValueForBDC(IRemoteObjectBase remoteObject, Model.FieldControlMetadata field, string value, out string compiledValue)
+		internal string SetMetadataValueForBDC(IRemoteObjectBase remoteObject, SPField field, string value, out string compiledValue)
 		{
 			//Reset message
 			string returnMessage = string.Empty;
@@ -539,7 +539,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 							//GET THE LOB FIELD FROM SOURCE METADATASET
 							if (_destinationList != null)
 							{
-								foreach (Pelvera.XPlica.Exporting.Model.FieldControlMetadata metadataType in _destinationList.GetFieldMetadataCollection())
+								foreach (SPField metadataType in _destinationList.GetFieldMetadataCollection())
 								{
 									try
 									{
@@ -668,7 +668,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		/// <param name="content"></param>
 		/// <param name="compiledValue"></param>
 		/// <param name="details"></param>
-		internal string GetPropertyIDCompiledValue(Pelvera.XPlica.Exporting.Model.FieldControlMetadata field, string content, out string compiledValue, out LobSystemDetails details)
+		internal string GetPropertyIDCompiledValue(SPField field, string content, out string compiledValue, out LobSystemDetails details)
 		{
 			string returnMessage = string.Empty;
 			string filter = string.Empty;
@@ -787,7 +787,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		/// <param name="field"></param>
 		/// <param name="fieldName"></param>
 		/// <param name="queryValue"></param>
-		internal string Resolve(Pelvera.XPlica.Exporting.Model.FieldControlMetadata field, string fieldName, string queryValue)
+		internal string Resolve(SPField field, string fieldName, string queryValue)
 		{
 			BDCFieldsResolver bdcResolver = null;
 			ResolveResult resolveResult = null;

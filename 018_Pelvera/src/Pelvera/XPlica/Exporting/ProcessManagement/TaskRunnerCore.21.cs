@@ -21,7 +21,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     {
         #region PRIVATE METHODS...
 
-        private void ImportFile(Files.SourceFile file, string absoluteSourceFilePath, double innerProcessIndex,
+        private void ImportFile(SPFile file, string absoluteSourceFilePath, double innerProcessIndex,
              bool writeStreamBuffering, HttpWebResponse response)
         {
             if (PrepareFileImport(file, absoluteSourceFilePath, innerProcessIndex))
@@ -37,7 +37,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             //Check the file publish available...
                             if (_destinationList.IsFilePublishingEnabled())
                             {
-                                Files.SourceFile destinationSpFile = null;
+                                SPFile destinationSpFile = null;
                                 // This runs only when publishing is on in the destination list. If
                                 // the move succeeds but gives back no file, the action destination
                                 // keeps the drop-off location.
@@ -297,7 +297,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
         }
 
-        private bool ImportFileFromSource(Files.SourceFile file, HttpWebResponse response)
+        private bool ImportFileFromSource(SPFile file, HttpWebResponse response)
         {
             bool returnState = false;
             bool isPublishNeeded = false;

@@ -27,6 +27,7 @@ using Pelvera.XPlica.DMS;
 using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using Pelvera.XPlica.Exporting;
+using Item = Pelvera.SharePoint.Remoting.SPListItem;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

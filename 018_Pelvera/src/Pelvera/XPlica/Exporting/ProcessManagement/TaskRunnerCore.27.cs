@@ -22,7 +22,8 @@ using Pelvera.XPlica.Exporting.Report;
 using Microsoft.SharePoint.Client;
 using Pelvera.SharePoint.Remoting.SiteManagement;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
-using Folder = Pelvera.SharePoint.Remoting.ListManagement.ItemManagement.Folder;
+using Folder = Pelvera.SharePoint.Remoting.SPFolder;
+using Permission = Pelvera.SharePoint.Remoting.SPRoleDefinition;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

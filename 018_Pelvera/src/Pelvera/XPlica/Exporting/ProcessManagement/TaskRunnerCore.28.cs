@@ -13,7 +13,7 @@ using Pelvera.XPlica.Exporting.ProcessManagement;
 using Pelvera.XPlica.Exporting.RemotingManagement;
 using PelveraSP = Pelvera.SharePoint.Remoting.RequestManagement;
 using Microsoft.SharePoint.Client;
-using Permission = Pelvera.XPlica.Exporting.Model.Permission;
+using Permission = Pelvera.SharePoint.Remoting.SPRoleDefinition;
 using CSOM = Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using CSOM15 = Pelvera.XPlica.Exporting.XPlicaListManagement15;
 

@@ -6,7 +6,7 @@ using System.Data;
 using Pelvera.XPlica.Exporting;
 using Pelvera.XPlica.Exporting.Model;
 using Pelvera.Windows.Application;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 using System.Collections;
 using System.Web.Services;
 using System.Windows.Forms;

@@ -12,10 +12,10 @@ using Pelvera.XPlica.Exporting.Application;
 using Pelvera.Windows.Application.Logging;
 
 // Import Path Definitions
-using C = Pelvera.XPlica.Exporting.Helper.Constants;
-using AppConstants = Pelvera.XPlica.Exporting.Application.ConstantsApp;
-using SPConstants = Pelvera.XPlica.Exporting.SOM.ConstantsSP;
-using CommonConstants = Pelvera.XPlica.Exporting.Helper.Constants.ConstantsCommon;
+using C = Pelvera.XPlica.Exporting.Constants;
+using AppConstants = Pelvera.XPlica.Exporting.ProcessManagement.ConstantsApp;
+using SPConstants = Pelvera.XPlica.Exporting.ProcessManagement.ConstantsSP;
+using CommonConstants = Pelvera.XPlica.Exporting.ProcessManagement.CommonConstants;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
@@ -39,7 +39,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <remarks>
         /// Check out the specified file if the destination is SharePoint 2010 or earlier and perform check in after updation was successfull
         /// </remarks>
-        private bool UpdateMetadataValues(SP.ISPFile file, out string fileVersion, out string fileSize)
+        private bool UpdateMetadataValues(SPFile file, out string fileVersion, out string fileSize)
         {
             bool isUpdationSuccess = true;
             string status = string.Empty;
@@ -158,7 +158,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// For earlier versions with web service access, the item is updated through the web service when it belongs to a document set or contains BDC fields.
         /// Permissions are re-applied for the latest version when permission migration is enabled.
         /// </remarks>
-        private bool UpdateMetadataValues(SP.ISPListItem item, SP.ISPListItem sourceItem, string absoluteSourceFilePath, bool hasUnique, bool isCreatedByXPlica, out string fileVersion, out string fileSize, out string message)
+        private bool UpdateMetadataValues(SPListItem item, SPListItem sourceItem, string absoluteSourceFilePath, bool hasUnique, bool isCreatedByXPlica, out string fileVersion, out string fileSize, out string message)
         {
             bool isUpdationSuccess = true;
             string status = string.Empty;
@@ -315,7 +315,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Case 1: When the destination sharepoint version is SharePoint 2007 and web service access is available, set the values by using web service
         /// Case 2: Otherwise, update the destination item normally
         /// </remarks>
-        private bool UpdateMetadataValuesForFolderItem(SP.ISPListItem item, SP.ISPListItem sourceItem, string sourceUrl, bool hasUnique, out string fileVersion, out string fileSize)
+        private bool UpdateMetadataValuesForFolderItem(SPListItem item, SPListItem sourceItem, string sourceUrl, bool hasUnique, out string fileVersion, out string fileSize)
         {
             bool isUpdationSuccess = true;
             string status = string.Empty;
@@ -402,7 +402,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Sets the metadata values from the specified data row
         /// </summary>
         /// <returns>returns whether the task is success or not</returns>
-        private string SetMetadataValues(SP.ISPFile file, DataRow metadataRow, out bool mandatoryFieldValueError)
+        private string SetMetadataValues(SPFile file, DataRow metadataRow, out bool mandatoryFieldValueError)
         {
             StringBuilder mandatoryCheckBuilder = new StringBuilder();
             mandatoryFieldValueError = false;
@@ -413,7 +413,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // when a field assignment or the whole loop throws.
                 _destinationList.UtcDateTimeKind = DateTimeKind.Local;
 
-                foreach (SP.ISPField loopField in _listCache.CopyExternalAssociatedFields.Keys)
+                foreach (SPField loopField in _listCache.CopyExternalAssociatedFields.Keys)
                 {
                     try
                     {
@@ -491,7 +491,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Sets the metadata values from specified data row
         /// </summary>
         /// <returns>returns whether the task is success or not</returns>
-        private string SetMetadataValues(SP.ISPListItem item, DataRow metadataRow, out bool mandatoryFieldValueError)
+        private string SetMetadataValues(SPListItem item, DataRow metadataRow, out bool mandatoryFieldValueError)
         {
             StringBuilder mandatoryCheckBuilder = new StringBuilder();
             mandatoryFieldValueError = false;
@@ -503,7 +503,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // only the fields assigned in this pass.
                 _doesItemContainsBDCField = false;
 
-                foreach (SP.ISPField loopField in _listCache.CopyExternalAssociatedFields.Keys)
+                foreach (SPField loopField in _listCache.CopyExternalAssociatedFields.Keys)
                 {
                     try
                     {
@@ -561,7 +561,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Sets the metadata values from the specified data row
         /// </summary>
         /// <returns>returns whether the task is success or not</returns>
-        private string SetMetadataValues(SP.ISPFolder targetFolder, DataRow metadataRow, out bool mandatoryFieldValueError)
+        private string SetMetadataValues(SPFolder targetFolder, DataRow metadataRow, out bool mandatoryFieldValueError)
         {
             StringBuilder mandatoryCheckBuilder = new StringBuilder();
             mandatoryFieldValueError = false;
@@ -569,7 +569,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 _destinationList.UtcDateTimeKind = DateTimeKind.Local;
 
-                foreach (SP.ISPField loopField in _listCache.CopyExternalAssociatedFields.Keys)
+                foreach (SPField loopField in _listCache.CopyExternalAssociatedFields.Keys)
                 {
                     try
                     {
@@ -638,7 +638,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// object that matches none of the branches receives no value, and compiledMetadataValue
         /// remains null.
         /// </summary>
-        private void SetMetadata(SP.ISPObject remoteObject, SP.ISPField field, string metadataValue, out string compiledMetadataValue)
+        private void SetMetadata(Pelvera.SharePoint.Remoting.RequestManagement.IRemoteObject remoteObject, SPField field, string metadataValue, out string compiledMetadataValue)
         {
             compiledMetadataValue = null;
 
@@ -648,30 +648,30 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             try
             {
                 // For File Objects
-                if (typeof(SP.ISPFile).Equals(remoteObject.GetType()))
+                if (typeof(SPFile).Equals(remoteObject.GetType()))
                 {
-                    SP.ISPFile fileObject = null;
-                    fileObject = remoteObject as SP.ISPFile;
+                    SPFile fileObject = null;
+                    fileObject = remoteObject as SPFile;
 
                     SetMetadataValue(fileObject, field, metadataValue, out compiledMetadataValue, assignFrom);
 
                     fileObject = null;
                 }
                 // For Folder Objects
-                else if (typeof(SP.ISPFolder).Equals(remoteObject.GetType()))
+                else if (typeof(SPFolder).Equals(remoteObject.GetType()))
                 {
-                    SP.ISPFolder folderObject = null;
-                    folderObject = remoteObject as SP.ISPFolder;
+                    SPFolder folderObject = null;
+                    folderObject = remoteObject as SPFolder;
 
                     SetMetadataValue(folderObject, field, metadataValue, out compiledMetadataValue, assignFrom);
 
                     folderObject = null;
                 }
                 // For List Item objects
-                else if (typeof(SP.ISPListItem).Equals(remoteObject.GetType()))
+                else if (typeof(SPListItem).Equals(remoteObject.GetType()))
                 {
-                    SP.ISPListItem listItemObject = null;
-                    listItemObject = remoteObject as SP.ISPListItem;
+                    SPListItem listItemObject = null;
+                    listItemObject = remoteObject as SPListItem;
 
                     SetMetadataValue(listItemObject, field, metadataValue, out compiledMetadataValue, assignFrom);
                     listItemObject = null;

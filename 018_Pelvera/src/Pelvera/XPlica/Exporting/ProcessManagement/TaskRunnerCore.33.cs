@@ -10,7 +10,7 @@ using Pelvera.Common.Logging;
 using Pelvera.Common.Diagnostics;
 using Pelvera.Common.Collections;
 
-using Pelvera.Common.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 
 using Pelvera.DMS;
 
@@ -26,6 +26,10 @@ using Pelvera.SharePoint.Remoting.ListDocumentManagement.SharePointUserProfileSe
 
 using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Exporting.ConfigurationManagement;
+using File = Pelvera.SharePoint.Remoting.SPFile;
+using Folder = Pelvera.SharePoint.Remoting.SPFolder;
+using Item = Pelvera.SharePoint.Remoting.SPListItem;
+using Field = Pelvera.SharePoint.Remoting.SPField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -24,7 +24,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <param name="columnName"></param>
         /// <param name="outResult"></param>
         /// <returns></returns>
-        private string AssignAlternateValue(object obj, RemoteObjectType objType, Pelvera.XPlica.Exporting.SharePointWebReference.Field field, string columnName, out bool outResult)
+        private string AssignAlternateValue(object obj, RemoteObjectType objType, SPField field, string columnName, out bool outResult)
         {
             // Returns the assignment result message, or an empty string when no mapping applies.
             // outResult is true whenever a fallback mapping exists for the column, even if its
@@ -57,17 +57,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // mapping messages are returned unchanged.
                         if (objType == RemoteObjectType.RootWeb)
                         {
-                            returnResult = SetMetadataValue(obj as Pelvera.XPlica.Exporting.SharePointWebReference.RootWeb, field, substituteValue, out metadata, AssignMetadataFrom.SharePoint);
+                            returnResult = SetMetadataValue(obj as SPFile, field, substituteValue, out metadata, AssignMetadataFrom.SharePoint);
                         }
                         // Extract Folder metadata
                         else if (objType == RemoteObjectType.SPFolder)
                         {
-                            returnResult = SetMetadataValue(obj as Pelvera.XPlica.Exporting.SharePointWebReference.SPFolder, field, substituteValue, out metadata, AssignMetadataFrom.SharePoint);
+                            returnResult = SetMetadataValue(obj as SPFolder, field, substituteValue, out metadata, AssignMetadataFrom.SharePoint);
                         }
                         // Extract Document metadata
                         else if (objType == RemoteObjectType.SPFile)
                         {
-                            returnResult = SetMetadataValue(obj as Pelvera.XPlica.Exporting.SharePointWebReference.SPFile, field, substituteValue, out metadata, AssignMetadataFrom.SharePoint);
+                            returnResult = SetMetadataValue(obj as SPListItem, field, substituteValue, out metadata, AssignMetadataFrom.SharePoint);
                         }
                     }
                 }
@@ -81,7 +81,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <param name="column"></param>
         /// <param name="field"></param>        
         /// <returns></returns>
-        private bool CheckMetadataColumnExistence(LibraryMetadataColumn column, Pelvera.XPlica.Exporting.SharePointWebReference.Field field)
+        private bool CheckMetadataColumnExistence(LibraryMetadataColumn column, SPField field)
         {
             // Indexes _copylibraryMetadataTable by the field's internal name with no existence
             // check, so a field missing from that table throws instead of returning false. The
@@ -98,7 +98,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// </summary>
         /// <param name="item"></param>
         /// <returns></returns>
-        private string SetColumnValues(Pelvera.XPlica.Exporting.SharePointWebReference.SPFile item, ref bool mandatoryFieldValueError)
+        private string SetColumnValues(SPListItem item, ref bool mandatoryFieldValueError)
         {
             StringBuilder mandatoryFiedlsWithBlanks = new StringBuilder();
 
@@ -395,7 +395,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// </summary>
         /// <param name="file"></param>
         /// <returns></returns>
-        private string SetSpecificValues(Pelvera.XPlica.Exporting.SharePointWebReference.RootWeb file, ref bool mandatoryFiedlValueError)
+        private string SetSpecificValues(SPFile file, ref bool mandatoryFiedlValueError)
         {
             StringBuilder mandatoryFiedlsWithBlanks = new StringBuilder();
             try
@@ -460,7 +460,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// </summary>
         /// <param name="item"></param>
         /// <returns></returns>
-        private string SetSpecificValues(Pelvera.XPlica.Exporting.SharePointWebReference.SPFile item, ref bool mandatoryFieldValueError)
+        private string SetSpecificValues(SPListItem item, ref bool mandatoryFieldValueError)
         {
             StringBuilder mandatoryFieldsWithBlanks = new StringBuilder();
             // This overload resets the error flag on entry; the other overloads leave the caller's
@@ -535,7 +535,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// </summary>
         /// <param name="folder"></param>
         /// <returns></returns>
-        private string SetSpecificValues(Pelvera.XPlica.Exporting.SharePointWebReference.SPFolder folder, ref bool mandatoryFiedlValueError)
+        private string SetSpecificValues(SPFolder folder, ref bool mandatoryFiedlValueError)
         {
             StringBuilder mandatoryFiedlsWithBlanks = new StringBuilder();
             try
@@ -600,7 +600,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <param name="field"></param>
         /// <param name="errorMessage"></param>
         /// <returns></returns>
-        private string FetchRepairedUserValue(string repairedValue, Pelvera.XPlica.Exporting.SharePointWebReference.Field field, ref string errorMessage)
+        private string FetchRepairedUserValue(string repairedValue, SPField field, ref string errorMessage)
         {
             StringBuilder repairedValueBuilder = new StringBuilder();
             StringBuilder errorValueBuilder = new StringBuilder();

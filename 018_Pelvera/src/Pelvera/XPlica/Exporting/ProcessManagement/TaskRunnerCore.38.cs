@@ -14,7 +14,7 @@ using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.Taxonomy;
 using Pelvera.XPlica.Exporting.Log;
 using ClientUser = Microsoft.SharePoint.Client.User;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 
 using QueryCamlType = Pelvera.DMS.QueryCamlType;
 using Pelvera.XPlica.Exporting.Model;

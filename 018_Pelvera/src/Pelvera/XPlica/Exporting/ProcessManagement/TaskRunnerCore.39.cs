@@ -485,7 +485,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <param name="isItem">if set to <c>true</c> [is item].</param>
         /// <param name="isDiscussion">if set to <c>true</c> [is discussion].</param>
         /// <returns>Returns true for success.</returns>
-        private bool PersistSystemData(Pelvera.XPlica.Exporting.Content.FileItem file, bool isItem = false, bool isDiscussion = false)
+        private bool PersistSystemData(FileItem file, bool isItem = false, bool isDiscussion = false)
         {
             bool result = true;
 
@@ -617,7 +617,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// </summary>
         /// <param name="file">FileItem type source.</param>
         /// <param name="isFolderItem">if set to <c>true</c> [is folder item].</param>
-        private bool PersistSystemData(Pelvera.XPlica.Exporting.Content.FileItem file, bool isFolderItem)
+        private bool PersistSystemData(FileItem file, bool isFolderItem)
         {
             bool result = true;
 

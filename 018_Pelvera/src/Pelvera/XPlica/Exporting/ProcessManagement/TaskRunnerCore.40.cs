@@ -17,6 +17,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     using ListItem = Microsoft.SharePoint.Client.ListItem;
     using User = Microsoft.SharePoint.Client.User;
     using Pelvera.XPlica.Exporting.XPlicaListManagement15;
+    using XPlicaListItem = Pelvera.SharePoint.Remoting.SPListItem;
 
     public partial class TaskRunnerCore : TaskRunnerBase, ITaskRunner
     {

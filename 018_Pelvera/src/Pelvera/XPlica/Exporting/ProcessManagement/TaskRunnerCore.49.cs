@@ -13,7 +13,7 @@ using TermGroup = Microsoft.SharePoint.Client.Taxonomy.TermGroup;
 using Pelvera.XPlica.Exporting.IO;
 using Pelvera.XPlica.Exporting.CustomActions;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 using Microsoft.SharePoint.Client.WorkflowServices;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.XPlica.Exporting.mscomm;

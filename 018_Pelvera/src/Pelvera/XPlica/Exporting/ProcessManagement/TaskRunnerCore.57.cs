@@ -7,7 +7,7 @@ using System.Text.RegularExpressions;
 using System.Linq;
 
 using Pelvera.XPlica.Exporting.Model;
-using Pelvera.XPlica.Exporting.Constants;
+using static Pelvera.XPlica.Exporting.Constants;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using Pelvera.XPlica.Exporting;

@@ -14,7 +14,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     using Pelvera.DMS.Authentication;
     using Pelvera.Licensing;
     using Pelvera.Licensing.Types;
-    using Pelvera.Windows.Application.Logging.ErrorLog;
+    using static Pelvera.Windows.Application.Logging.ErrorLog;
     using Pelvera.XPlica.Exporting;
     using Pelvera.XPlica.Exporting.Model;
     using Pelvera.XPlica.Exporting.MapManagement;
@@ -260,7 +260,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Copy file column to metadata rule row.
         /// </summary>
         /// <param name="file"></param>
-        private void CopyCustomColumnsIntoMetadataRuleRow(Pelvera.XPlica.Exporting.XPlicaListManagement15.File file)
+        private void CopyCustomColumnsIntoMetadataRuleRow(Pelvera.SharePoint.Remoting.SPFile file)
         {
             // These are declared outside the loops so that both catch blocks can log the key,
             // value and type of the field that was being processed when the failure happened.
@@ -470,7 +470,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Copy Metadata To Rule Row.
         /// </summary>
         /// <param name="folder"></param>
-        private void CopyCustomColumnsIntoMetadataRuleRow(Pelvera.XPlica.Exporting.XPlicaListManagement15.Folder folder)
+        private void CopyCustomColumnsIntoMetadataRuleRow(Pelvera.SharePoint.Remoting.SPFolder folder)
         {
             DateTime dateTimeValue = DateTime.MinValue;
             string key = string.Empty;

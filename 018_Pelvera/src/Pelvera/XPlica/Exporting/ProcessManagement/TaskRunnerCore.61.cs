@@ -30,7 +30,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         _runnerCore._sourceWeb.RequestManager.FlushRequest(RequestType.BulkFileDownload);
                         return;
                     }
-                    STP.StoragePoint.Library dataItem = null;
+                    SPFolder dataItem = null;
                     try {
                         // For sources of the MOSSOrEarlier family, the destination item count is
                         // fetched once while the list is still marked as having no items. A
@@ -141,7 +141,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             /// When the list is null or reading throws, all three flags keep their default of
             /// false, the same as the parameterless constructor.
             /// </summary>
-            public SPListSettings(Pelvera.Remoting.XPlicaListManagement.clsSharepointList sourceList) {
+            public SPListSettings(IXPlicaList sourceList) {
                 try {
                     if (sourceList != null) {
                         VersioningEnabled = sourceList.EnableVersioning;
@@ -182,13 +182,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             private string _postId = string.Empty;
             public ItemExportHandler() {
             }
-            public void Prepare(TaskRunnerCore runnerCore, Pelvera.Remoting.XPlicaListManagement.clsSharepointList sourceList, STP.StoragePoint.Library destinationFolder, bool doesListCreatedbyXPlica) {
+            public void Prepare(TaskRunnerCore runnerCore, IXPlicaList sourceList, SPFolder destinationFolder, bool doesListCreatedbyXPlica) {
                 _runnerCore = runnerCore;
                 _sourceList = sourceList;
                 _destinationFolder = destinationFolder;
                 _doesListCreatedbyXPlica = doesListCreatedbyXPlica;
             }
-            public void Prepare(TaskRunnerCore runnerCore, Pelvera.Remoting.XPlicaListManagement.clsSharepointList sourceList, STP.StoragePoint.Library destinationFolder, bool doesListCreatedbyXPlica, string postId) {
+            public void Prepare(TaskRunnerCore runnerCore, IXPlicaList sourceList, SPFolder destinationFolder, bool doesListCreatedbyXPlica, string postId) {
                 _runnerCore = runnerCore;
                 _sourceList = sourceList;
                 _destinationFolder = destinationFolder;
@@ -331,7 +331,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                         // through ExportListItem.
                                         if (itemResult.HasAttachment) {
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(br.ks(), br.la(), br.lg());
-                                            STP.StoragePoint.Library dataItemFolder = null;
+                                            SPFolder dataItemFolder = null;
                                             try {
                                                 if (_sourceList.OwnerSiteSettings.XPV.VersionFamily < Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline2013) {//on premise
                                                     dataItemFolder = _runnerCore._sourceList.CreateNewFolderItem(itemResult.XmlNode);

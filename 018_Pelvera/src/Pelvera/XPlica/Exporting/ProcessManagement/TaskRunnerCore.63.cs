@@ -22,7 +22,7 @@ using Pelvera.Windows.Application;
 using Pelvera.Windows.Application.Logging;
 
 using Pelvera.XPlica.Exporting.Model;
-using Pelvera.XPlica.Exporting.Model.ItemOptions;
+using static Pelvera.XPlica.Exporting.Model.ItemOptions;
 using Pelvera.XPlica.Exporting.Configuration;
 using Pelvera.XPlica.Exporting.ProcessManagement.ExportingHistoryReportCreator;
 using Pelvera.XPlica.Exporting.PermissionManagement;

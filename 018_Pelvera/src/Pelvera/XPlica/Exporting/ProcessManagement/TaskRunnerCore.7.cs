@@ -32,9 +32,11 @@ using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using System.Timers;
 using System.Security.Permissions;
 using System.Web.Services.Protocols;
-using LicenseManager = Pelvera.DMS.Licensing.LicenseManager;
-using ErrorLogger = Pelvera.DMS.Logging.ErrorLogger;
-using ListItem = Pelvera.XPlica.Exporting.Data.ListItem;
+using LicenseManager = Pelvera.XPlica.Exporting.LicenseManager;
+using ErrorLogger = Pelvera.Windows.Application.Logging.ErrorLog;
+using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
+using Web = Pelvera.SharePoint.Remoting.SPWeb;
+using List = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

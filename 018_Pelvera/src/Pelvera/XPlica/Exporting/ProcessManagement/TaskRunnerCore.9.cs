@@ -13,7 +13,7 @@ using Pelvera.Windows.Application.Text;
 using Pelvera.DMS;
 using Pelvera.XPlica;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using ListDataService15 = Pelvera.XPlica.Exporting.XPlicaListManagement15.XPlicaListDataService15;
+using ListDataService15 = Pelvera.SharePoint.Remoting;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
@@ -23,7 +23,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Only the option to migrate from SharePoint copies attachments, and it targets the
         /// current _targetItem. Failures are logged and do not stop the item.
         /// </summary>
-        private void MigrateAttachments(ListDataService15.XPlicaSourceListItem sourceItem)
+        private void MigrateAttachments(ListDataService15.SPListItem sourceItem)
         {
             try
             {
@@ -127,7 +127,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // column chosen here.
                         if (_isNoReferenceColumnFound && _sourceList.SPFiles != null)
                         {
-                            foreach (ListDataService15.XPlicaSourceFile _sourcelist in _sourceList.SPFiles)
+                            foreach (ListDataService15.SPFile _sourcelist in _sourceList.SPFiles)
                             {
                                 // The candidate is built as the files collection URL, then "/",
                                 // then the file URL, and compared with the decoded, trimmed
@@ -206,7 +206,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// The fieldDisplayName argument is not read here, so _sourceReferenceField must already be
         /// set. Any exception resets the value to empty.
         /// </summary>
-        private void GetReferenceValue(ListDataService15.XPlicaSourceListItem sourceItem, string fieldDisplayName)
+        private void GetReferenceValue(ListDataService15.SPListItem sourceItem, string fieldDisplayName)
         {
             
             _sourceReferenceValue = "";
@@ -218,7 +218,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 CultureInfo cultureSource = new CultureInfo(_sourceList.SPWebRegionalCalenderName, false);
                 if (_sourceList.SPFields != null && sourceItem != null)
                 {
-                    foreach (ListDataService15.XPlicaSourceField sourceField in _sourceList.SPFields)
+                    foreach (ListDataService15.SPField sourceField in _sourceList.SPFields)
                     {
                         // A text field named like the destination link column is skipped, so it
                         // can never be taken as the reference column.
@@ -326,7 +326,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// The file variant looks the field up by the trimmed display name and stores it in
         /// _sourceReferenceField for later calls.
         /// </summary>
-        private void GetReferenceValue(ListDataService15.XPlicaSourceFileItem sourceFile, string fieldDisplayName)
+        private void GetReferenceValue(ListDataService15.SPFile sourceFile, string fieldDisplayName)
         {
 
             _sourceReferenceValue = "";
@@ -336,7 +336,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 if (_sourceList.SPFields != null && sourceFile != null)
                 {
-                    foreach (ListDataService15.XPlicaSourceField sourceField in _sourceList.SPFields)
+                    foreach (ListDataService15.SPField sourceField in _sourceList.SPFields)
                     {
                         if (string.Compare(sourceField.DisplayName, fieldDisplayName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0)
                         {
@@ -414,7 +414,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 if (_sourceList.SPFields != null)
                 {
-                    foreach (ListDataService15.XPlicaSourceField _sourceField in _sourceList.SPFields)
+                    foreach (ListDataService15.SPField _sourceField in _sourceList.SPFields)
                     {
                         if (_sourceField.DisplayName.Equals(Constants.DESTINATIONLINKCOLUMNNAME, StringComparison.InvariantCultureIgnoreCase) && _sourceField.Type.Equals(Constants.SPFIELDTYPE_TEXT, StringComparison.InvariantCultureIgnoreCase))
                         {
@@ -503,7 +503,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 if (_destinationList.SPFields != null)
                 {
-                    foreach (ListDataService15.XPlicaSourceField _destinationField in _destinationList.SPFields)
+                    foreach (ListDataService15.SPField _destinationField in _destinationList.SPFields)
                     {
                         // The same skip as on the source side: the destination link text column is
                         // never chosen.

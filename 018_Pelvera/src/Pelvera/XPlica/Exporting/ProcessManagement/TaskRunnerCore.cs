@@ -29,7 +29,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// The constructor for a top-level area, migrated into a target web. The second
             /// overload takes a target area instead.
             /// </summary>
-            public AreaExportHandler(TaskRunnerCore c, TreeviewXML_BrowserData.IArea e, TreeviewXML_BrowserData.IWeb f, TreeviewXML_BrowserData.IWeb g, bool h)
+            public AreaExportHandler(TaskRunnerCore c, Area e, SPWeb f, SPWeb g, bool h)
             {
                 _runnerCore = c;
                 _sourceArea = e;
@@ -37,7 +37,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 _sourceWeb = f;
                 _doesRootWebNewlyCreated = h;
             }
-            public AreaExportHandler(TaskRunnerCore c, TreeviewXML_BrowserData.IArea e, TreeviewXML_BrowserData.IArea f, bool g)
+            public AreaExportHandler(TaskRunnerCore c, Area e, Area f, bool g)
             {
                 _runnerCore = c;
                 _sourceArea = e;
@@ -62,9 +62,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     AreaCollectCompleteArg info = (AreaCollectCompleteArg)result;
                     
-                    TreeviewXML_BrowserData.IWeb web = _sourceArea.GetParentWeb().GetWebManager().GetWebById(info.GetWebUrl(), null, false);
+                    SPWeb web = _sourceArea.GetParentWeb().GetWebManager().GetWebById(info.GetWebUrl(), null, false);
 
-                    TreeviewXML_BrowserData.IArea area = new TreeviewXML_BrowserData.Area(_sourceArea.GetParentWeb(), web, info);
+                    Area area = new Area(_sourceArea.GetParentWeb(), web, info);
 
                     // _isSubArea decides which pair of targets is used. The first constructor sets
                     // only the web targets and the second only _targetArea, so the flag has to
@@ -93,7 +93,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
         public partial class AttachmentExportHandler : IAttachmentExportHandler, IListItemExportHandler, IPermissionsExportCheck, IExceptionHandler
         {
-            public AttachmentExportHandler(TaskRunnerCore c, TreeviewXML_BrowserData.IWeb e, TreeviewXML_BrowserData.IListItem f, TreeviewXML_BrowserData.IListItem g, TreeviewXML_BrowserData.IList h, string s)
+            public AttachmentExportHandler(TaskRunnerCore c, SPWeb e, SPListItem f, SPListItem g, IXPlicaList h, string s)
             {
                 // _itemID is set to empty and then overwritten by s, so a null s leaves it null.
                 _itemID = string.Empty;
@@ -104,7 +104,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 _parentList = h;
                 _itemID = s;
             }
-            public AttachmentExportHandler(TaskRunnerCore c, TreeviewXML_BrowserData.IWeb e, TreeviewXML_BrowserData.IListItem f, TreeviewXML_BrowserData.IDocumentFolder g, TreeviewXML_BrowserData.IList h, string s)
+            public AttachmentExportHandler(TaskRunnerCore c, SPWeb e, SPListItem f, SPFolder g, IXPlicaList h, string s)
             {
                 _itemID = string.Empty;
                 _runnerCore = c;
@@ -128,7 +128,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     return _itemID;
                 }
             }
-            public TreeviewXML_BrowserData.IList ParentList
+            public IXPlicaList ParentList
             {
                 get
                 {
@@ -186,7 +186,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// associated, or, on the CSOM path, it is created as a web content type without
             /// association. An existing type on the CSOM path needs no action here.
             /// </summary>
-            void IContentTypeRequestHandler.OnCreateUnavailable(TreeviewXML_BrowserData.IContentType contentType)
+            void IContentTypeRequestHandler.OnCreateUnavailable(SPContentType contentType)
             {
                 bool isCsom = false;
 
@@ -284,7 +284,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
         public partial class ListExportHandler : IListExportHandler, IListCollectSettings, IListItemExportHandler, IPermissionsExportCheck, IExceptionHandler, IAsyncListExportHandler
         {
-            public ListExportHandler(TaskRunnerCore c, TreeviewXML_BrowserData.IWeb e, TreeviewXML_BrowserData.IWeb f, bool g)
+            public ListExportHandler(TaskRunnerCore c, SPWeb e, SPWeb f, bool g)
             {
                 _runnerCore = c;
                 _sourceWeb = e;
@@ -314,7 +314,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 try
                 {
-                    TreeviewXML_BrowserData.IList list = new TreeviewXML_BrowserData.List(((ListCollectCompleteArg)result).GetList(), _sourceWeb);
+                    IXPlicaList list = new TreeviewXML_BrowserData.List(((ListCollectCompleteArg)result).GetList(), _sourceWeb);
                     _runnerCore.MigrateList(list, _sourceWeb, _targetWeb, _doesWebCreated);
                 }
                 catch (Exception ex)
@@ -371,15 +371,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 _listItem = f;
                 _canProceed = _runnerCore._canProceedItemMigration;
             }
-            void IPermissionsRequestHandler.OnCreateUnavailableGroup(TreeviewXML_BrowserData.IGroup group)
+            void IPermissionsRequestHandler.OnCreateUnavailableGroup(SPGroup group)
             {
                 _runnerCore.MigrateGroup(_isRoleAssociationRequired, group);
             }
-            void IPermissionsRequestHandler.OnCreateUnavailableUser(TreeviewXML_BrowserData.IUser user)
+            void IPermissionsRequestHandler.OnCreateUnavailableUser(SPUser user)
             {
                 _runnerCore.MigrateUser(user);
             }
-            void IPermissionsRequestHandler.OnCreateUnavailableRole(TreeviewXML_BrowserData.IRole role)
+            void IPermissionsRequestHandler.OnCreateUnavailableRole(SPRoleDefinition role)
             {
                 _runnerCore.MigrateRole(role);
             }
@@ -413,7 +413,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             #region Constructors...
 
-            internal GenericRequestHandler(TaskRunnerCore c, TreeviewXML_BrowserData.IDocumentFolder e, string f, TreeviewXML_BrowserData.IDocumentFolder g, double h, bool s)
+            internal GenericRequestHandler(TaskRunnerCore c, SPFolder e, string f, SPFolder g, double h, bool s)
             {
                 _runnerCore = c;
 
@@ -435,14 +435,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 _sourceList = _runnerCore._sourceList;
                 _doesListCreatedByXPlica = s;
 
-                _query = new TreeviewXML_BrowserData.ListItemQuery();
+                _query = new SPQuery();
                 StringBuilder sbView = new StringBuilder();
                 // Explicit field references are added only when the task has a query. Otherwise
                 // the field set is left at the query's default. The second constructor always adds
                 // them.
                 if (_runnerCore._taskSettings.IsQueryAvailable)
                 {
-                    foreach (TreeviewXML_BrowserData.IField field in _sourceList.GetFields())
+                    foreach (SPField field in _sourceList.GetFields())
                     {
                         // Produces one element per source field, for example <FieldRef Name
                         // ="Title"/> when StringFormat.Quotes wraps the name in double quotes.
@@ -479,7 +479,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// Same as the constructor above, except that fields are always listed and the extra
             /// string v is forwarded to Prepare.
             /// </summary>
-            internal GenericRequestHandler(TaskRunnerCore c, TreeviewXML_BrowserData.IDocumentFolder e, string f, TreeviewXML_BrowserData.IDocumentFolder g, double h, bool s, string v)
+            internal GenericRequestHandler(TaskRunnerCore c, SPFolder e, string f, SPFolder g, double h, bool s, string v)
             {
                 _runnerCore = c;
 
@@ -500,9 +500,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 _doesListCreatedByXPlica = s;
 
 
-                _query = new TreeviewXML_BrowserData.ListItemQuery();
+                _query = new SPQuery();
                 StringBuilder sbView = new StringBuilder();
-                foreach (TreeviewXML_BrowserData.IField field in _sourceList.GetFields())
+                foreach (SPField field in _sourceList.GetFields())
                 {
                     sbView.Append("<FieldRef Name =" + StringFormat.Quotes(field.GetName()) + "/>");
                 }
@@ -584,7 +584,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 get { return Guid.Empty; }
             }
-            public TreeviewXML_BrowserData.ListItemQuery ViewQuery
+            public SPQuery ViewQuery
             {
                 get { return _query; }
             }
@@ -733,7 +733,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         public partial class WebExportHandler : IListItemExportHandler, IPermissionsExportCheck, IExceptionHandler
         {
-            public WebExportHandler(TaskRunnerCore c, TreeviewXML_BrowserData.IWeb e, TreeviewXML_BrowserData.IWeb f, bool g)
+            public WebExportHandler(TaskRunnerCore c, SPWeb e, SPWeb f, bool g)
             {
                 _runnerCore = c;
                 _sourceWeb = e;
@@ -757,7 +757,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     WebCollectCompleteArg info = (WebCollectCompleteArg)result;
 
-                    TreeviewXML_BrowserData.IWeb web = new TreeviewXML_BrowserData.Web(info.GetId(), info.GetWebUrl(), _sourceWeb);
+                    SPWeb web = new TreeviewXML_BrowserData.Web(info.GetId(), info.GetWebUrl(), _sourceWeb);
                     _runnerCore.MigrateWeb(web, _sourceWeb, _targetWeb, _doesRootWebNewlyCreated);
                 }
                 catch (Exception ex)
