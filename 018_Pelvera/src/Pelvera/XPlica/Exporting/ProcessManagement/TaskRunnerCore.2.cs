@@ -33,7 +33,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		#region Private methods
 
 		private void ExportWeb(
-			XPlicaListManagement11.WebData sourceWeb, XPlicaListManagement11.WebData destinationWeb, bool isWebCreated)
+			SPWeb sourceWeb, SPWeb destinationWeb, bool isWebCreated)
 		{
 			try
 			{

@@ -21,7 +21,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// On completion of that, the evaluates all the users and groups mapping and assign the tranformed permission
         /// to the item in destination.
         /// </remarks>
-        public bool BreakRoleInheritance(Core92.ListItem spItem, String sourceUrl, bool itemHasUniquerole, Core92.ListItem sourceItem)
+        public bool BreakRoleInheritance(SPListItem spItem, String sourceUrl, bool itemHasUniquerole, SPListItem sourceItem)
         {
             bool canproceed = true;
             string errormsg = string.Empty;
