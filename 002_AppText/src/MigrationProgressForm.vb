@@ -279,8 +279,8 @@ Partial Public Class MigrationProgressForm
             Me.PreparationProgress.Value = 0
             Me.StatusLabel.Text = StringTable.PreparingText()
             ' The log folder must exist before the activity persistence is created in it.
-            If Not IO.Directory.Exists(Startup._logFolder) Then
-                IO.Directory.CreateDirectory(Startup._logFolder)
+            If Not System.IO.Directory.Exists(Startup._logFolder) Then
+                System.IO.Directory.CreateDirectory(Startup._logFolder)
             End If
             retVal = Me._taskRunner.CreateTaskActivityPersistance(Startup._logFolder)
             Me.CmdEndTask.Enabled = True

@@ -1,8 +1,8 @@
 // Stand-in for the DSOFile COM library (document properties of Office files). It reads the summary, document
 // summary and custom properties of real files: OLE compound files (.doc, .xls, .ppt, .msg, …) through OpenMcdf
 // and the property-set streams in them, Office Open XML packages (.docx, .xlsx, .pptx, …) through
-// DocumentFormat.OpenXml. Saving writes back the properties of Open XML packages; OLE property sets are read-only
-// here (Save throws NotSupportedException for them).
+// DocumentFormat.OpenXml; any other file opens with empty property sets. Saving writes back the properties of Open
+// XML packages; OLE property sets are read-only here (Save throws NotSupportedException for them).
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -47,8 +47,9 @@ namespace DSOFile
             _isOle = IsCompoundFile(_fileName);
             if (_isOle)
                 ReadCompoundFile();
-            else
+            else if (IsPackage(_fileName))
                 ReadOpenXmlPackage();
+            // Any other file (plain text, images …) opens with empty property sets, as DSOFile opens it on NTFS.
             _dirty = false;
             _isOpen = true;
         }
@@ -105,6 +106,15 @@ namespace DSOFile
             {
                 var header = new byte[8];
                 return stream.Read(header, 0, 8) == 8 && header.SequenceEqual(signature);
+            }
+        }
+
+        private static bool IsPackage(string fileName)
+        {
+            using (var stream = new FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            {
+                var header = new byte[4];
+                return stream.Read(header, 0, 4) == 4 && header.SequenceEqual(new byte[] { 0x50, 0x4B, 0x03, 0x04 });
             }
         }
 

@@ -41,14 +41,15 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public string Info { get; set; } = string.Empty;
     }
 
-    /// <summary>Which part of a source folder is imported.</summary>
+    /// <summary>Which part of a source folder is imported. The whole tree is the default (TaskRunner.17 traverses a
+    /// folder's files and subfolders for the default value).</summary>
     public enum FolderTraversalOption
     {
+        AllFilesAndFolders,
         None,
         TopFolderOnly,
         TopLevelFilesOnly,
         FilesOnly,
-        FoldersOnly,
-        AllFilesAndFolders
+        FoldersOnly
     }
 }

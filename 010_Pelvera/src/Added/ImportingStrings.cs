@@ -34,7 +34,9 @@ namespace Pelvera.Dockit.Importing
     public static partial class ApplicationStringConstants
     {
         public const string AfterItemProcess = nameof(AfterItemProcess);
-        public const string BackSlash = nameof(BackSlash);
+        // The separator of a source path's folders (TaskRunner.17 takes a file's name after it): the host file
+        // system's, a backslash on Windows.
+        public static readonly string BackSlash = System.IO.Path.DirectorySeparatorChar.ToString();
         public const string BeforeItemProcess = nameof(BeforeItemProcess);
         public const string CaptureDocumentSetVersionFailed = nameof(CaptureDocumentSetVersionFailed);
         public const string CreatingFolderLevelFailed = nameof(CreatingFolderLevelFailed);

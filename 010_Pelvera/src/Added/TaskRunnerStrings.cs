@@ -553,7 +553,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     }
     public static partial class ApplicationConstants
     {
-        public const string CSVMigration = nameof(CSVMigration);
+        public const string CSVMigration = TaskTypeValue.ContentImport; // the task type of a migration driven by a CSV list of paths: the runner's batch import (TaskRunner.20 reads its batch file)
         public const string CSVMigrationv10 = nameof(CSVMigrationv10);
         public const string CopyMetaDataFileSuffix = nameof(CopyMetaDataFileSuffix);
         public static class CustomSourceColumns
@@ -585,8 +585,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     {
         public const string HistoryandAudit = nameof(HistoryandAudit);
         public const string IsEnabled = nameof(IsEnabled);
-        public const string ItemFullPath = nameof(ItemFullPath);
-        public const string ItemServerPath = nameof(ItemServerPath);
+        public const string ItemFullPath = StringResource.SourcePathColumnName; // the entry's columns as TaskRunner.14 reads them
+        public const string ItemServerPath = StringResource.DestinationUrlColumnName;
         public const string Metadata = nameof(Metadata);
         public const string OwnerandAuthor = nameof(OwnerandAuthor);
         public const string SharingSiteTitle = nameof(SharingSiteTitle);
@@ -745,9 +745,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     {
         public const string DIRECTORYINFO_SECURITY_EXCEPTION_MESSAGE = nameof(DIRECTORYINFO_SECURITY_EXCEPTION_MESSAGE);
         public const string EXCEL_FILE_EXTENSION = nameof(EXCEL_FILE_EXTENSION);
-        public const string FORWARDSLASH = nameof(FORWARDSLASH);
-        public static readonly char[] FORWARDSLASH_CHARACTER = nameof(FORWARDSLASH_CHARACTER).ToCharArray();
-        public const string IMPORTINGFILES_SEARCHPATTERN = nameof(IMPORTINGFILES_SEARCHPATTERN);
+        public const string FORWARDSLASH = "/"; // the URL separator its name states, not a text of the table (as 023's MigrationSettings)
+        public static readonly char[] FORWARDSLASH_CHARACTER = { '/' }; // the same separator as a character
+        public const string IMPORTINGFILES_SEARCHPATTERN = "*"; // the search pattern of the files and folders counted: all
         public const string ROOTLOCATION = nameof(ROOTLOCATION);
     }
     public static partial class TaskTypeValue
@@ -761,7 +761,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public const string MetadataAdditionPreview = nameof(MetadataAdditionPreview);
         public const string MetadataOnlyMigration = nameof(MetadataOnlyMigration);
         public const string MetadataReimport = nameof(MetadataReimport);
-        public const string SharePointContentReimport = nameof(SharePointContentReimport);
+        public const string SharePointContentReimport = "REIMPORT_TASK_PREFIX" + DocumentMigration; // the re-import of a document migration: TaskRunner.21 names it by its re-import prefix (TaskRunner.REIMPORT_TASK_PREFIX) before the task's type
     }
     public static partial class ErrorLogNames
     {

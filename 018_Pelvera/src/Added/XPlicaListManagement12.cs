@@ -254,7 +254,10 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         [XmlEnum(Name = "Draft")]
         Draft,
         [XmlEnum(Name = "Scheduled")]
-        Scheduled
+        Scheduled,
+        // No status to set: the runner (.40) leaves the item's status as the library gives it. The service is never sent it.
+        [XmlIgnore]
+        NoStatus
     }
 
     [Serializable]

@@ -20,6 +20,12 @@ namespace Pelvera.XPlica
         /// Name constraints will be followed based on destination(File System) limits.
         /// </summary>
         FileSystemEncodingRules,
+        /// <summary>
+        /// The name is read from a column of the metadata file (018's runner, TaskRunnerCore.23).</summary>
+        TakeFromColumn,
+        /// <summary>
+        /// The name given in the task (018's runner, TaskRunnerCore.23).</summary>
+        SetManually,
     }
 
     /// <summary>
@@ -69,7 +75,10 @@ namespace Pelvera.XPlica
         /// <summary>
         /// Approver comments will be imported to a SharePoint column.
         /// </summary>
-        SharePointColumn
+        SharePointColumn,
+        /// <summary>
+        /// Approver comments are not imported (018's runner, TaskRunnerCore.15 and .38).</summary>
+        DoNotImport
     }
 
     /// <summary>
@@ -93,6 +102,9 @@ namespace Pelvera.XPlica
         /// Dates are taken from a column of the external metadata source (ListDetailsCache in 018).
         /// </summary>
         ExternalColumn,
+        /// <summary>
+        /// A date given in the task (018's runner, TaskRunnerCore.35 and .36).</summary>
+        Specified,
     }
 
     /// <summary>
@@ -116,6 +128,9 @@ namespace Pelvera.XPlica
         /// Users are taken from a column of the external metadata source (ListDetailsCache in 018).
         /// </summary>
         ExternalColumn,
+        /// <summary>
+        /// A user given in the task (018's runner, TaskRunnerCore.36 and .37).</summary>
+        Specified,
     }
 
     /// <summary>

@@ -65,7 +65,7 @@ namespace Pelvera.SharePoint.Lists
         private Dictionary<string, Dictionary<string, string>> ReadFolderDefaults()
         {
             var folders = new Dictionary<string, Dictionary<string, string>>(StringComparer.OrdinalIgnoreCase);
-            SP.File file = ClientContext.Web.GetFileByServerRelativeUrl(ServerRelativeUrl + LocationBasedDefaultsFile);
+            SP.File file = ClientContext.Web.GetFileByServerRelativeUrl(RootFolderServerRelativeUrl + LocationBasedDefaultsFile);
             SP.ClientResult<Stream> content = file.OpenBinaryStream();
             try
             {

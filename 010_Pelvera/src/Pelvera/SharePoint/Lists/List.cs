@@ -56,7 +56,7 @@ namespace Pelvera.SharePoint.Lists
         }
 
         /// <summary>The library's root folder.</summary>
-        public RemoteFolder RootFolder => new RemoteFolder(this, ServerRelativeUrl);
+        public RemoteFolder RootFolder => new RemoteFolder(this, RootFolderServerRelativeUrl);
 
         /// <summary>The folder at a path relative to the library's web ("Docs/F1"); it need not exist yet.</summary>
         public RemoteFolder TargetFolderLocation(string siteRelativePath)
@@ -224,12 +224,18 @@ namespace Pelvera.SharePoint.Lists
             return _list.Id;
         }
 
-        /// <summary>The library's server-relative URL (of its root folder, without a trailing slash).</summary>
-        public string ServerRelativeUrl => _list.RootFolder.ServerRelativeUrl.TrimEnd('/');
-        public string RootFolderServerRelativeUrl => ServerRelativeUrl;
+        /// <summary>
+        /// The library's URL as the runner holds it beside its entries' destinations, which are full URLs (TaskRunner.15
+        /// strips it from a destination to find the folders below the library, compares the two, and keeps it as the
+        /// previous destination): the full URL of its root folder, without a trailing slash.
+        /// </summary>
+        public string ServerRelativeUrl => GetUrl();
+
+        /// <summary>The server-relative URL of the library's root folder, without a trailing slash.</summary>
+        public string RootFolderServerRelativeUrl => _list.RootFolder.ServerRelativeUrl.TrimEnd('/');
 
         /// <summary>The library's URL relative to its web (no leading slash).</summary>
-        public string SiteRelativeUrl => ServerRelativeUrl.Substring(_list.ParentWeb.ServerRelativeUrl.TrimEnd('/').Length).TrimStart('/');
+        public string SiteRelativeUrl => RootFolderServerRelativeUrl.Substring(_list.ParentWeb.ServerRelativeUrl.TrimEnd('/').Length).TrimStart('/');
 
         /// <summary>The library's full URL.</summary>
         public string GetUrl()

@@ -3,6 +3,7 @@
 // names here), written from those callers: where it is, uploading its content, check-out and check-in, renaming and
 // deleting, and the field values staged to go with an upload, over SharePoint's client library (in this build the stand-in in stubs/Microsoft.SharePoint.Client).
 using System;
+using System.Linq;
 using System.IO;
 using SP = Microsoft.SharePoint.Client;
 
@@ -114,8 +115,9 @@ namespace Pelvera.SharePoint.Lists
         /// <summary>The folder that holds the file.</summary>
         public override RemoteFolder ParentFolder => new RemoteFolder(List, _serverRelativeUrl.Substring(0, _serverRelativeUrl.LastIndexOf('/')));
 
-        /// <summary>The file's version label under the name TaskRunner.Main reads it by.</summary>
-        public string VersionLabel => GetVersion();
+        /// <summary>The file's version label under the name TaskRunner.Main reads it by; none (null) for a file that is not
+        /// in the library yet.</summary>
+        public string VersionLabel => Exists ? GetVersion() : null;
 
         /// <summary>The id of the file's content type (empty when the file is missing).</summary>
         public string ContentType
@@ -189,6 +191,10 @@ namespace Pelvera.SharePoint.Lists
                 SP.ListItem item = File.ListItemAllFields;
                 foreach (System.Collections.Generic.KeyValuePair<string, string> pair in _stagedValues)
                 {
+                    // A staged value is set and otherwise ignored (SetMetaDataIgnore): one for a field the library
+                    // does not have is left out.
+                    if (!List.Fields.Any(field => string.Equals(field.InternalName, pair.Key, StringComparison.OrdinalIgnoreCase)))
+                        continue;
                     DateTimeKind kind;
                     DateTime date;
                     if (_stagedKinds.TryGetValue(pair.Key, out kind) && DateTime.TryParse(pair.Value, out date))

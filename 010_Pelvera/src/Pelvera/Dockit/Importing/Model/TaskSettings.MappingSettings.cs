@@ -14,6 +14,10 @@ namespace Pelvera.Dockit.Importing.Model
         {
             Metadata metadata = MappingMetadata;
             MetadataSettings settings = new MetadataSettings();
+            // The task names no file or folder names: items keep their own (with no name and no alternate, the
+            // runner's default naming, TaskRunner.12 and 13, takes the item's name).
+            settings.AlternateFileName = string.Empty;
+            settings.AlternateFolderName = string.Empty;
             settings.FileContentTypeOption = metadata.FileContentTypeOption;
             settings.FileContentType = metadata.FileContentType;
             settings.FolderContentTypeOption = metadata.FolderContentTypeOption;

@@ -35,10 +35,22 @@ namespace Pelvera.Dockit.Importing.Model
         /// <summary>The rows of the metadata file, as IsValidMetadataTable counted them.</summary>
         public long TotalMeatadataCount { get; private set; }
 
-        /// <summary>Checks the metadata file of the task's mapping and counts its rows (TotalMeatadataCount).</summary>
+        /// <summary>
+        /// Checks the metadata file of the task's mapping and counts its rows (TotalMeatadataCount). A text file (.csv,
+        /// .txt) is checked and counted by the program's own reader of delimited files, as the run reads it
+        /// (ReadMetadataFile); a workbook goes through the OLE DB check.
+        /// </summary>
         public bool IsValidMetadataTable()
         {
             long recordCount;
+            string extension = System.IO.Path.GetExtension(MetadataFileName ?? string.Empty).ToLowerInvariant();
+            if (extension == ".csv" || extension == ".txt")
+            {
+                // Throws with the reader's message when the file is missing or has no header.
+                MetadataFileHelper.LoadMetadataTable(MetadataFileName, MetadataSheetName, true);
+                TotalMeatadataCount = GetFileLinesCount(MetadataFileName);
+                return true;
+            }
             bool isValid = IsValidMetadataTable(MetadataFileName, MetadataSheetName, out recordCount);
             TotalMeatadataCount = recordCount;
             return isValid;

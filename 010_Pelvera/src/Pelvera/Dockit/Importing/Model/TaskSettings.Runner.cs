@@ -63,21 +63,34 @@ namespace Pelvera.Dockit.Importing.Model
 
         public System.IO.StreamReader Reader { get; set; }
 
-        /// <summary>Checks the content file (and its sheet) that the run reads its items from.</summary>
+        /// <summary>
+        /// Checks the content file (and its sheet) that the run reads its items from. A text file (.csv, .txt) is
+        /// checked by the program's own reader of delimited files, as the run pages it (TaskRunner.16), its header and
+        /// first row then standing as the content page; a workbook goes through the OLE DB check.
+        /// </summary>
         public bool IsValidContentTable()
         {
             long recordCount;
+            string extension = System.IO.Path.GetExtension(ContentFileName ?? string.Empty).ToLowerInvariant();
+            if (extension == ".csv" || extension == ".txt")
+            {
+                // Throws with the reader's message when the file is missing or has no header.
+                DocumentTools.MetadataFileHelper.LoadMetadataTable(ContentFileName, ContentSheetName, true);
+                ReadAsPage(1, 1);
+                return true;
+            }
             return IsValidMetadataTable(ContentFileName, ContentSheetName, out recordCount);
         }
 
+        /// <summary>The earlier run's activity log as the re-import filter leaves it in the task's folder (027 ReImportFilter.Save).</summary>
         public string TaskSettingReimportActivityFile
         {
-            get { return ReimportActivityFileName; }
+            get { return TaskSettingsFolderPath + "\\ReimportActivity.csv"; }
         }
 
         public string TaskSettingReimportErrorActivityFile
         {
-            get { return ReimportErrorActivityFileName; }
+            get { return TaskSettingsFolderPath + "\\ReimportErrorActivity.csv"; }
         }
 
         private void AddRunnerTables()

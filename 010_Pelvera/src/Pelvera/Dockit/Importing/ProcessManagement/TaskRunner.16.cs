@@ -95,7 +95,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 for (int imports = 1; imports <= _importSourceCount; imports++)
                 {
                     bool isSelected = false;
-                    int entryId = 0;
+                    // The entry whose earlier activity a re-import looks up: the entry at this line of the list, unless its type reads it below.
+                    int entryId = imports;
                     _actionTime = DateTime.Now;
                     _topFolderServerRelativeUrl = string.Empty;
                     DataRow batchDataRow = null;

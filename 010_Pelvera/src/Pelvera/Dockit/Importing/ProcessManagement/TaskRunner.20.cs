@@ -104,7 +104,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         private string _actionFileVersion = string.Empty;
         private string _pendingItemStatus = string.Empty;
         private string _activityLogPath = string.Empty;
-        private string _taskHistoryPath = string.Empty;
+        // The task's history folder: the folder of its run (TaskRunnerBase), which nothing else assigned it.
+        private string _taskHistoryPath => _taskRunUpdationPath;
         private DateTime _actionTime = DateTime.Now;
 
         private TaskRunnerStatusUpdateEventSource _eventSource = new TaskRunnerStatusUpdateEventSource();

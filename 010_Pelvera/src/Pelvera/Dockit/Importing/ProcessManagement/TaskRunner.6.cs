@@ -79,11 +79,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     _fileFullPath = _curItem.SourcePath;
                     _shreDocVersion = _curItem.DocumentVersion;
 
-                    // DefaultFields is read by fixed position: 0 is the destination file, 1
-                    // approval status, 2 created-by, 3 created date, 4 modified date, 5 created-by
-                    // name, 6 modified-by name, 7 destination version. The producer of these
-                    // details must keep that order.
-                    _destFile = (File)_curItem.DefaultFields[0].Value;
+                    // DefaultFields is read by fixed position, in AssignDefaultFieldsValue's order
+                    // (TaskRunner.5): 0 the content type (a destination file only where a producer
+                    // puts one there), 7 the check-in comment.
+                    _destFile = _curItem.DefaultFields[0].Value as File;
                     _destDocVersion = _curItem.DefaultFields[7].Value.ToString();
                     _curFile = _remoteFile as VPFile;
                     _curList = _curFile.List;
@@ -597,7 +596,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 _result = _curItem.SUCCESS;
                 _importComments = GetImportComments(_curItem.DefaultFields[7].Value.ToString(),false);
                
-                File _destinationFile = (File)_curItem.DefaultFields[0].Value;
+                File _destinationFile = _curItem.DefaultFields[0].Value as File;
 
                 if (_result)
                 {

@@ -97,7 +97,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         private const string _str_Computer = nameof(_str_Computer);
         private const string _str_Copyright = nameof(_str_Copyright);
         private const string _str_DateAcquired = nameof(_str_DateAcquired);
-        private const string _str_DocumentLibrary = nameof(_str_DocumentLibrary);
+        // The base type name of a document library (SharePoint's BaseType.DocumentLibrary, as List.BaseType gives it).
+        private const string _str_DocumentLibrary = "DocumentLibrary";
         private const string _str_FileName = nameof(_str_FileName);
         private const string _str_FileNameExtension = nameof(_str_FileNameExtension);
         private const string _str_FileSize = nameof(_str_FileSize);
@@ -215,11 +216,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
         /// <summary>
         /// Opens the run's activity log and error activity log in activityLogPath (each with its header row), before
-        /// RunTask; CloseTaskActivityPersistance closes them.
+        /// RunTask; CloseTaskActivityPersistance closes them. The run is initialized first (TaskRunner.20 Initialize:
+        /// a fresh validation record and the product's text delimiter, which the logs' rows are joined with).
         /// </summary>
         public bool CreateTaskActivityPersistance(string activityLogPath)
         {
             bool success = false;
+            Initialize();
             try
             {
                 _activityLogPath = activityLogPath;

@@ -19,7 +19,9 @@ namespace Pelvera.XPlica.Exporting.Model
         public enum ExistingViewSettingsOptions
         {
             DontOverwrite,
-            Overwrite
+            Overwrite,
+            // Existing views keep their settings and take the source's values in addition (018's runner .25).
+            AppendSourceValuesToTheExistingValues
         }
 
         /// <summary>

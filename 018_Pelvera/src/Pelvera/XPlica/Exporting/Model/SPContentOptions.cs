@@ -62,7 +62,9 @@ namespace Pelvera.XPlica.Exporting.Model
         {
             Site = 0,
             List = 1,
-            Both = 2
+            Both = 2,
+            // No workflow type chosen (018's runners .13 and .15 test for it).
+            None = 3
         }
 
         /// <summary>

@@ -104,7 +104,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // it is opened only if its size in KB is within the buffering limit, or if
                 // buffering is allowed. Otherwise the result is null and the caller logs and
                 // returns false.
-                if (targetList.Context.Credentials.SpVersion() >= SPVersionFamily.SPS2010)
+                if (targetList.Context.Credentials.SpVersion() >= SPVersionFamily.Sps2010)
                 {
                     destinationFileStream = destinationFile.OpenBinaryStream();
                 }

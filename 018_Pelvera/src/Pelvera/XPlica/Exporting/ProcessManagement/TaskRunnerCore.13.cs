@@ -255,7 +255,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         _itemIdTable.Add(sourceListItem.Id, targetItem.Id);
 
                     //Migrate workflow
-                    if (_taskSettings.SharePointContentOptions.WorkflowOption == SPContentOptions.WorkflowSettings.Migrate && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowSettingsOptions.None && typeof(XListItem).Equals(sourceItem.GetType()) && _workflowInstances != null && !_workflowInstances.ContainsKey(targetItem) && sourceListItem.WorkflowInstances.Count > 0)
+                    if (_taskSettings.SharePointContentOptions.WorkflowOption == SPContentOptions.WorkflowSettings.Migrate && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.None && typeof(XListItem).Equals(sourceItem.GetType()) && _workflowInstances != null && !_workflowInstances.ContainsKey(targetItem) && sourceListItem.WorkflowInstances.Count > 0)
                     {
                         // Copies the instances into a new list so that the queued entry does not
                         // hold the source collection itself.
@@ -267,7 +267,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
 
                     //Migrates workflow data for 2013 workflows in site migration option.
-                    if (_isSiteLevelMigration && _taskSettings.SharePointContentOptions.WorkflowOption == SPContentOptions.WorkflowSettings.Migrate && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowSettingsOptions.None && typeof(XListItem).Equals(sourceItem.GetType()) && sourceListItem.ParentList.ParentWeb.Version.GetVersionFamily() == SPVersionFamily.SharePoint2013 && targetItem.ParentList.ParentWeb.Version.GetVersionFamily() == SPVersionFamily.SharePoint2013 && _workflowInstances2013 != null && !_workflowInstances2013.ContainsKey(targetItem))
+                    if (_isSiteLevelMigration && _taskSettings.SharePointContentOptions.WorkflowOption == SPContentOptions.WorkflowSettings.Migrate && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.None && typeof(XListItem).Equals(sourceItem.GetType()) && sourceListItem.ParentList.ParentWeb.Version.GetVersionFamily() == SPVersionFamily.SharePoint2013 && targetItem.ParentList.ParentWeb.Version.GetVersionFamily() == SPVersionFamily.SharePoint2013 && _workflowInstances2013 != null && !_workflowInstances2013.ContainsKey(targetItem))
                     {
                         List<string> inprocessInstance = GetWorkflowInstances2013(sourceListItem);
                         // Items with no in-process instances are not queued.

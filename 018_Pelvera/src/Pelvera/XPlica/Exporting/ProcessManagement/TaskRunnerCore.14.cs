@@ -419,8 +419,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                         && _taskSettings.SharePointContentOptions.WorkflowType != XpUserMapping.Disable
                         && _workflowInstances2013 != null && sourceListItem != null && destinationItem != null
-                        && sourceListItem.GetList().GetStore().GetVersion().GetVersionFamily() == SPVersionFamily.Store2013 &&
-                        destinationItem.GetList().GetStore().GetVersion().GetVersionFamily() == SPVersionFamily.Store2013
+                        && sourceListItem.GetList().GetStore().GetVersion().GetVersionFamily() == SPVersionFamily.SharePoint2013 &&
+                        destinationItem.GetList().GetStore().GetVersion().GetVersionFamily() == SPVersionFamily.SharePoint2013
                         && !_workflowInstances2013.ContainsKey(destinationItem))
                     {
                         List<string> associations = GetWorkflowInstances2013(sourceListItem);

@@ -92,7 +92,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         //Item unique permissions migration sholud happen only when Migrate option is selected for Item unique permissions
                         if ((isWebLevelMigration
                             && (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both
-                            || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Web))
+                            || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Site))
                             || (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List
                             || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both))
                         {
@@ -155,7 +155,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                             //we need to add workflow instance's workflow ID -> item ID mapping, inorder to migrate workflow instances
                             if (_taskSettings.SharePointContentOptions.WorkflowOption == Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
-                                && _taskSettings.SharePointContentOptions.WorkflowType != Exporting.Model.SPContentOptions.WorkflowSettingsOption.None
+                                && _taskSettings.SharePointContentOptions.WorkflowType != Exporting.Model.SPContentOptions.WorkflowTypes.None
                                 && _workflowInstances != null
                                 && !_workflowInstances.ContainsKey(destinationSPFolder.ParentPath)
                                 && sourceFolder.ParentPath.WorkflowInstances.Count > 0)
@@ -174,7 +174,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // and, we need workflow instance and  workflow association table for 2013 to 2013 site level migration only
                             if (_isSiteLevelMigration
                                 && _taskSettings.SharePointContentOptions.WorkflowOption == Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
-                                && _taskSettings.SharePointContentOptions.WorkflowType != Exporting.Model.SPContentOptions.WorkflowSettingsOption.None
+                                && _taskSettings.SharePointContentOptions.WorkflowType != Exporting.Model.SPContentOptions.WorkflowTypes.None
                                 && sourceFolder.ListObject.ParentWeb.WebApplication.VersionFamily == SPVersionFamily.SharePoint2013
                                 && destinationSPFolder.ListObject.ParentWeb.WebApplication.VersionFamily == SPVersionFamily.SharePoint2013
                                 && _workflowInstances2013 != null
@@ -197,7 +197,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         //Item unique permissions migration sholud happen only when Migrate option is selected for Item unique permissions
                         if ((isWebLevelMigration
                             && (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both
-                            || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Web))
+                            || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Site))
                             || (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List
                             || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both))
                         {
@@ -231,7 +231,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     if (_sourceList.BaseType == 1)
                     {
                         //Skip migrating the contents of the list if it contains valid workflow and custom workflow skip option is selected
-                        if (isListRootFolder || !_isWorkflowExists || _taskSettings.SharePointContentOptions.ExistingWorkflows != SPContentOptions.ExistingWorkflowsOption.Skip)
+                        if (isListRootFolder || !_isWorkflowExists || _taskSettings.SharePointContentOptions.ExistingWorkflows != SPContentOptions.WorkflowsConflict.Skip)
                         {
                             // Lists that this tool created do not get the extra major version
                             // bump.
@@ -532,17 +532,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // settings are left unchanged and only a log entry is written.
                 if (_sourceList.IsContentApprovalEnabled)
                 {
-                    _columnMappingSettings.MetadataSettings.FileContentApprovalStatus = ContentApprovalStatusOptions.Approved;
-                    _columnMappingSettings.MetadataSettings.FileApproverCommentsOption = ApproverCommentOptions.Migrate;
-                    _columnMappingSettings.MetadataSettings.FolderContentApprovalStatus = ContentApprovalStatusOptions.Approved;
-                    _columnMappingSettings.MetadataSettings.FolderApproverCommentsOption = ApproverCommentOptions.Migrate;
+                    _columnMappingSettings.MetadataSettings.FileContentApprovalStatus = ContentApprovalStatusOptions.FromSource;
+                    _columnMappingSettings.MetadataSettings.FileApproverCommentsOption = ApproverCommentOptions.FromSource;
+                    _columnMappingSettings.MetadataSettings.FolderContentApprovalStatus = ContentApprovalStatusOptions.FromSource;
+                    _columnMappingSettings.MetadataSettings.FolderApproverCommentsOption = ApproverCommentOptions.FromSource;
                 }
                 else
                 {
-                    _columnMappingSettings.MetadataSettings.FileContentApprovalStatus = ContentApprovalStatusOptions.Published;
-                    _columnMappingSettings.MetadataSettings.FileApproverCommentsOption = ApproverCommentOptions.DoNotMigrate;
-                    _columnMappingSettings.MetadataSettings.FolderContentApprovalStatus = ContentApprovalStatusOptions.Published;
-                    _columnMappingSettings.MetadataSettings.FolderApproverCommentsOption = ApproverCommentOptions.DoNotMigrate;
+                    _columnMappingSettings.MetadataSettings.FileContentApprovalStatus = ContentApprovalStatusOptions.DoNotImport;
+                    _columnMappingSettings.MetadataSettings.FileApproverCommentsOption = ApproverCommentOptions.DoNotImport;
+                    _columnMappingSettings.MetadataSettings.FolderContentApprovalStatus = ContentApprovalStatusOptions.DoNotImport;
+                    _columnMappingSettings.MetadataSettings.FolderApproverCommentsOption = ApproverCommentOptions.DoNotImport;
                 }
             }
             catch (Exception ex)

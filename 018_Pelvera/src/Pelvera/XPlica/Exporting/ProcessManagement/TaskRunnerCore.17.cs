@@ -109,7 +109,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 {
                                     if (_destinationList.Parent.GetSPVersion().ProductVersion <= SPVersionFamily.SP2013 && _x64updater != null && !_x64updater.CanUpdateSystemMetadata && _sourceList.Parent.GetSPVersion().ProductVersion == SPVersionFamily.SP2013)
                                     {
-                                        if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.AddContentType || _columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.AddContentType)
+                                        if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.FromSource || _columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.FromSource)
                                         {
                                             if (_sourceList.IsPublishingSite())
                                             {

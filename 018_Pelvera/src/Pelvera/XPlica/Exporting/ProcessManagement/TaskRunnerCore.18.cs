@@ -27,6 +27,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     using Pelvera.XPlica.Exporting.SOM;
     using Web = Pelvera.SharePoint.Remoting.SPWeb;
     using List = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+    using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
 
     /// <summary>
     /// 
@@ -307,8 +308,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // Content types are fetched through a request-complete handler only when
                         // creation is enabled for files or folders, the list has content types,
                         // and the template is not one of the excluded types.
-                        if ((_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.Create
-                            || _columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.Create)
+                        if ((_columnMappingSettings.MetadataSettings.FileContentTypeOption == Pelvera.XPlica.ContentTypeOptions.FromSource
+                            || _columnMappingSettings.MetadataSettings.FolderContentTypeOption == Pelvera.XPlica.ContentTypeOptions.FromSource)
                             && _sourceList.HasContentTypes() && _taskSettings.ListOption.MigrateContentTypes
                             && _sourceList.GetTemplateType() != 303 && _sourceList.GetTemplateType() != 102
                             && _sourceList.GetTemplateType() != 600)
@@ -356,8 +357,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             }
                         }
                         else if (_x64updater != null && !_x64updater.CanUpdateSystemMetadata && _sourceList.GetWeb().GetVersion().GetVersionFamily() == SPVersionFamily.OW12 && _canProceedItemMigration
-                            && (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.Create
-                            || _columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.Create) && _sourceList.HasContentTypes())
+                            && (_columnMappingSettings.MetadataSettings.FileContentTypeOption == Pelvera.XPlica.ContentTypeOptions.FromSource
+                            || _columnMappingSettings.MetadataSettings.FolderContentTypeOption == Pelvera.XPlica.ContentTypeOptions.FromSource) && _sourceList.HasContentTypes())
                         {
                             _actionResult = -1;
                             _actionSourceBaseURL = _sourceList.GetLocation();
@@ -971,7 +972,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                             // List workflows are skipped when the task is limited to site
                             // workflows.
-                            if (_sourceList.GetWeb().GetVersion().GetVersionFamily() > SPVersionFamily.OW11 && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.SiteContent)
+                            if (_sourceList.GetWeb().GetVersion().GetVersionFamily() > SPVersionFamily.OW11 && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.Site)
                             {
                                 string[] _cResult = null;
 
@@ -1107,7 +1108,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                             }
 
-                            if (_sourceList.GetWeb().GetVersion().GetVersionFamily() == SPVersionFamily.OW15 && _destinationList.GetWeb().GetVersion().GetVersionFamily() == SPVersionFamily.OW15 && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.SiteContent)
+                            if (_sourceList.GetWeb().GetVersion().GetVersionFamily() == SPVersionFamily.OW15 && _destinationList.GetWeb().GetVersion().GetVersionFamily() == SPVersionFamily.OW15 && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.Site)
                             {
                                 List<Workflow2013> workflowDetails = null;
                                 string eMessage = string.Empty;

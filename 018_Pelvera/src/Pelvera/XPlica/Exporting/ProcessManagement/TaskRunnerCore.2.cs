@@ -62,21 +62,21 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				{
 					try
 					{
-						List<XPlicaListManagement11.NavigationTreeNode> quickLaunchTree =
-							new List<XPlicaListManagement11.NavigationTreeNode>();
+						List<NavigationNode> quickLaunchTree =
+							new List<NavigationNode>();
 						var sourceList = _x64updaterSource.GetQuickLinks(sourceWeb.WebId, sourceWeb.WebUrl);
 						foreach (var nodes in sourceList)
 						{
-							var childNode = new List<XPlicaListManagement11.NavigationTreeNode>();
+							var childNode = new List<NavigationNode>();
 							if (nodes.ChildNodes != null)
 							{
 								foreach (var childs in nodes.ChildNodes)
 								{
-									childNode.Add(new XPlicaListManagement11.NavigationTreeNode(childs.Title, childs.Url,
+									childNode.Add(new NavigationNode(childs.Title, childs.Url,
 										null, childs.Order));
 								}
 							}
-							var node = new XPlicaListManagement11.NavigationTreeNode(nodes.Title, nodes.Url, childNode,
+							var node = new NavigationNode(nodes.Title, nodes.Url, childNode,
 								nodes.Order);
 							quickLaunchTree.Add(node);
 						}
@@ -113,21 +113,21 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						try
 						{
-							List<XPlicaListManagement11.NavigationTreeNode> globalNavigationTree =
-								new List<XPlicaListManagement11.NavigationTreeNode>();
+							List<NavigationNode> globalNavigationTree =
+								new List<NavigationNode>();
 							var sourceList = _x64updaterSource.GetTopLinks(sourceWeb.WebId, sourceWeb.WebUrl);
 							foreach (var nodes in sourceList)
 							{
-								var childNode = new List<XPlicaListManagement11.NavigationTreeNode>();
+								var childNode = new List<NavigationNode>();
 								if (nodes.ChildNodes != null)
 								{
 									foreach (var childs in nodes.ChildNodes)
 									{
-										childNode.Add(new XPlicaListManagement11.NavigationTreeNode(childs.Title,
+										childNode.Add(new NavigationNode(childs.Title,
 											childs.Url, null, childs.Order));
 									}
 								}
-								var node = new XPlicaListManagement11.NavigationTreeNode(nodes.Title, nodes.Url, childNode,
+								var node = new NavigationNode(nodes.Title, nodes.Url, childNode,
 									nodes.Order);
 								globalNavigationTree.Add(node);
 							}
@@ -984,7 +984,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						Constants.MigratingListViewWebpartsInListViewPagesMessage);
 
 					//Migrates webpart that are part of the List View Pages (LVWP)
-					if (_taskSettings.Webparts.listViewWebparts == ExistingWebpartSettings.Migrate)
+					if (_taskSettings.Webparts.listViewWebparts == WebpartOptions.Migrate)
 					{
 						try
 						{
@@ -1026,7 +1026,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 											var importStatus= new List<string>();
 									
 											string outputUrl = string.Empty;
-											if (_taskSettings.Webparts.webPartAction == ExistingWebpartSettings.Append)
+											if (_taskSettings.Webparts.webPartAction == ExistingWebpartSettings.Retain)
 											{
 												// check is destination page is checkedout by admin if yes checkined the page
 												outputUrl = destinationWeb.FileCheckIn(destinationPageUrl);
@@ -1203,7 +1203,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 							Constants.CompletedListViewWebpartsInListViewPagesProcessStepMessage);
 					}
 					//Form WebParts - Appending to the existing destination list form webparts.
-					if (_taskSettings.Webparts.formWebparts == ExistingWebpartSettings.Migrate)
+					if (_taskSettings.Webparts.formWebparts == WebpartOptions.Migrate)
 					{
 						ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.ExportingAssemblyConstants,
 							Constants.JobCategory, Constants.MigratingFormWebPartsMessage);
@@ -1332,7 +1332,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 
 					//Landing Page - Migrating the web pages which are assigned as the landing page of the list.
-					if (_taskSettings.Webparts.landingPage == ExistingWebpartSettings.Migrate &&
+					if (_taskSettings.Webparts.landingPage == WebpartOptions.Migrate &&
 					    !String.Equals(_destinationWeb.GetWelcomePageUrl(), XPlicaConstants.NotApplicableMessage,
 						    StringComparison.InvariantCultureIgnoreCase))
 					{
@@ -1508,7 +1508,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					}
 
 					//Page Webparts
-					if (_taskSettings.Webparts.pageWebparts == ExistingWebpartSettings.Migrate)
+					if (_taskSettings.Webparts.pageWebparts == WebpartOptions.Migrate)
 					{
 						ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.ExportingAssemblyConstants,
 							Constants.JobCategory, Constants.MigratingAllPagesWebpartsMessage);

@@ -385,7 +385,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         // list is moderated and the mapping does not say
                                         // DontImport.
                                         if (_columnMappingSettings != null &&
-                                           _columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.DontImport &&
+                                           _columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.DoNotImport &&
                                             _destinationList.IsListModerated())
                                         {
                                             #region World Wide Migration

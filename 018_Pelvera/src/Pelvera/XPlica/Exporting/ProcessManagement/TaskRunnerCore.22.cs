@@ -133,7 +133,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         // approval option is set and the destination list has
                                         // content approval enabled. Otherwise, these columns are
                                         // left alone.
-                                        if (((this._columnMappingSettings != null) && this._columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.Null) && _destinationList.IsContentApprovalEnabled())
+                                        if (((this._columnMappingSettings != null) && this._columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.DoNotImport) && _destinationList.IsContentApprovalEnabled())
                                         {
                                             file.SetProperty(Resources.ARS_APPROVALSTATUS, this._contentApprovalStatus.ToString());
                                             file.SetProperty(Resources.ARS_SPSDS_APPROVALCOMMENT, this._contentApprovalStatusComment);
@@ -759,12 +759,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     string approvalText = string.Empty;
                     switch (_columnMappingSettings.MetadataSettings.FolderContentApprovalStatus)
                     {
-                        case ContentApprovalStatusOptions.Null:
+                        case ContentApprovalStatusOptions.DoNotImport:
                             _contentApprovalStatusErrorDescription = "";
                             _contentApprovalStatus = SPContentApprovalStatusType.Pending;
                             _contentApprovalStatusComment = "";
                             break;
-                        case ContentApprovalStatusOptions.Source:
+                        case ContentApprovalStatusOptions.FromSource:
                             // With the Source option, approval is copied from the source folder's
                             // status and version label, and the comment macro is then replaced
                             // with that text.

@@ -172,7 +172,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         case NameOptions.SetManually:
                             this._newName = this._columnMappingSettings.MetadataSettings.FileName;
                             break;
-                        case NameOptions.Keep:
+                        case NameOptions.PreserveAfterEncoding:
 
                             DocumentLibraryColumnSettings fileName = null;
                             if (_listCache.MappedSystemFields.TryGetValue(VWAXPlicaListManagement15.br.pg(), out fileName))
@@ -238,7 +238,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         case NameOptions.SetManually:
                             this._newName = this._columnMappingSettings.MetadataSettings.FolderName;
                             break;
-                        case NameOptions.Keep:
+                        case NameOptions.PreserveAfterEncoding:
 
                             DocumentLibraryColumnSettings folderName = null;
                             if (_listCache.MappedSystemFields.TryGetValue(VWAXPlicaListManagement15.br.abx(), out folderName))

@@ -350,7 +350,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 this._foldersCreated++;
                                 this.AddImportedItems(sourceFolder.Name, this._actionTime, this._taskHistoryPath, Constant.sImportedFolder);
                                 
-                                if (this._columnMappingSettings.MetadataSettings.FolderContentTypeOption != ContentTypeOptions.None)
+                                if (this._columnMappingSettings.MetadataSettings.FolderContentTypeOption != ContentTypeOptions.DoNotImport)
                                 {
                                     // The && binds tighter than ||, so a content type warning
                                     // alone lets the status become Updated, even when mandatory
@@ -824,7 +824,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 checkInComments = comments;
 
-                if (this._taskSettings.FileOptions.CheckInCommentOption == CheckInCommentOptions.CheckInComment)
+                if (this._taskSettings.FileOptions.CheckInCommentOption == Model.CheckInCommentOptions.Specified)
                 {
                     if (isReplaceSlash)
                     {

@@ -326,7 +326,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             this._viewsOverwritten = 0;
             this._viewsCreated = 0;
 
-            if (_taskSettings.Metadata.ExportSharePointViews == MetadataSettings.ExportViewSettingsOptions.IncludeViews)
+            if (_taskSettings.Metadata.ExportSharePointViews == ExportSharePointViewsOptions.ExportAll)
             {
                 // A failure to show the start message is ignored so that view migration still
                 // runs.
@@ -343,7 +343,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             CreateListViews();
             BeginUpdateListViews();
 
-            if (_taskSettings.Metadata.viewOption == MetadataSettings.ExistingViewSettingsOptions.Overwrite)
+            if (_taskSettings.Metadata.viewOption == Model.MetadataSettings.ExistingViewSettingsOptions.Overwrite)
             {
                 try
                 {
@@ -392,7 +392,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             Dictionary<string, string> destinationListViewUrlDictionary = new Dictionary<string, string>();
             try
             {
-                if (_taskSettings.Metadata.ExportSharePointViews == MetadataSettings.ExportViewSettingsOptions.IncludeViews && _listCache != null &&
+                if (_taskSettings.Metadata.ExportSharePointViews == ExportSharePointViewsOptions.ExportAll && _listCache != null &&
                     _listCache.DestinationListCreateViews.Count > 0)
                 {
                     foreach (ListDetailsCache.FilePathInformation filePathInformation in _listCache.DestinationListCreateViews)
@@ -534,8 +534,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             try
             {
-                if (_taskSettings.Metadata.viewOption == MetadataSettings.ExistingViewSettingsOptions.Overwrite
-                    || _taskSettings.Metadata.viewOption == MetadataSettings.ExistingViewSettingsOptions.AppendSourceValuesToTheExistingValues)
+                if (_taskSettings.Metadata.viewOption == Model.MetadataSettings.ExistingViewSettingsOptions.Overwrite
+                    || _taskSettings.Metadata.viewOption == Model.MetadataSettings.ExistingViewSettingsOptions.AppendSourceValuesToTheExistingValues)
                 {
                     this.UpdateListViews();
                 }
@@ -622,7 +622,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // Nothing is done when views are excluded from export, when there is no cache, or
                 // when no update pairs exist.
-                if (_taskSettings.Metadata.ExportSharePointViews == MetadataSettings.ExportViewSettingsOptions.IncludeViews && _listCache != null && _listCache.DestinationListUpdateViews.Count > 0)
+                if (_taskSettings.Metadata.ExportSharePointViews == ExportSharePointViewsOptions.ExportAll && _listCache != null && _listCache.DestinationListUpdateViews.Count > 0)
                 {
                     foreach (var thisItem in _listCache.DestinationListUpdateViews)
                     {

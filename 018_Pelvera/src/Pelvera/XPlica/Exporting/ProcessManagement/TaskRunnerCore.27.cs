@@ -24,6 +24,8 @@ using Pelvera.SharePoint.Remoting.SiteManagement;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using Folder = Pelvera.SharePoint.Remoting.SPFolder;
 using Permission = Pelvera.SharePoint.Remoting.SPRoleDefinition;
+using UserGroup = Pelvera.SharePoint.Remoting.SPGroup;
+using SiteUser = Pelvera.SharePoint.Remoting.SharePointUser;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
@@ -637,7 +639,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     // The client object model path needs a 2010 or later target. On older targets
                     // only the non-domain branch below does anything.
-                    if (destinationWeb.GetIfRequestManagerIsRemoting().GetSPVersion() >= SPVersion.MOSS2010)
+                    if (destinationWeb.GetIfRequestManagerIsRemoting().GetSPVersion() >= SPVersionFamily.MOSS2010)
                     {
                         ClientContext destinationClientContext =
                             _destinationRequestManager.GetClientObject(
@@ -687,7 +689,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         try
                         {
-                            if (destinationWeb.GetIfRequestManagerIsRemoting().GetSPVersion() >= SPVersion.MOSS2010)
+                            if (destinationWeb.GetIfRequestManagerIsRemoting().GetSPVersion() >= SPVersionFamily.MOSS2010)
                             {
                                 ClientContext destinationClientContext =
                                     _destinationRequestManager.GetClientObject(
@@ -828,7 +830,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             try
             {
-                if (_taskSettings.PermissionSettings.migrateRoles == SPPermissionSettings.migrateOption.Yes)
+                if (_taskSettings.PermissionSettings.migrateRoles == SPPermissionSettings.PermissionOption.yes)
                 {
                     try
                     {

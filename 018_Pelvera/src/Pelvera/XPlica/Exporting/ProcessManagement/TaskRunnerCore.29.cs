@@ -376,7 +376,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     SourceGroup sourceGroup = _sourceList.getCSGroupManager().getGroup(member, true);
                     SourceGroup destGroup = _destinationList.getCSGroupManager().getGroup(member, true);
                     if (_taskSettings.PermissionSettings.migrateUserAndUserGroupsIfAvailable ==
-                        SPPermissionSettings.updateObjectsOption.UpdateNewOnly)
+                        SPPermissionSettings.updateObjectsOption.Ignore)
                     {
                         isTrue = UpdateGroup(sourceGroup,
                             destGroup, _destinationList.getCSGroupManager(), isUnique, false, ref err);
@@ -445,7 +445,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             bool isTrue = false;
 
             if (_taskSettings.PermissionSettings.migrateRoles ==
-                SPPermissionSettings.RoleMigrationOption.RolesWithPermissions)
+                SPPermissionSettings.PermissionOption.Migrate)
             {
                 try
                 {

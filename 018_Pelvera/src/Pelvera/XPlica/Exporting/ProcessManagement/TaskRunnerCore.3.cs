@@ -44,7 +44,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     _x64updater = null;
                 }
 
-                if (_taskSettings.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.RequestOption.Yes) //If option is YES
+                if (_taskSettings.Webparts.option == WebParts.WebpartOptions.Migrate) //If option is YES
                 {
 
                     #region List Webparts Export

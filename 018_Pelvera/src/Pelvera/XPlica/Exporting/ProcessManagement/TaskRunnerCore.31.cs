@@ -796,14 +796,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     // Leave_Empty resets the status to Pending with no comment, so no earlier
                     // value is carried over.
-                    case ContentApprovalStatusOptions.Leave_Empty:
+                    case ContentApprovalStatusOptions.DoNotImport:
                         {
                             _contentApprovalStatusErrorDescription = "";
                             _contentApprovalStatus = XPlicaListManagement12.SPContentApprovalStatusType.Pending;
                             _contentApprovalStatusComment = "";
                             break;
                         }
-                    case ContentApprovalStatusOptions.Source_File_Status:
+                    case ContentApprovalStatusOptions.FromSource:
                         {
                             // The source file status is mapped with the list history taken into
                             // account. The comment text is then built from the status that

@@ -275,7 +275,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // Permissions are re-applied when the option type is List or Both, or when it
                     // is Document during a web-level migration. Document without web-level
                     // migration is skipped.
-                    if ((isWebLevelMigration && (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Document || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)) || ((_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List) || (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)))
+                    if ((isWebLevelMigration && (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)) || ((_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List) || (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)))
                     {
                         BreakRoleInheritance(item, absoluteSourceFilePath, hasUnique, sourceItem);
                     }
@@ -364,7 +364,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // Break permissions if source folder is same version and permissions are active
                 if (_isLatestVersion && (object)item != null && _taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate && _sourceList.ParentWeb.Version.MajorComponent > 0)
                 {
-                    if ((isWebLevelMigration && (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Document || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)) || ((_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List) || (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)))
+                    if ((isWebLevelMigration && (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)) || ((_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List) || (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)))
                     {
                         BreakRoleInheritance(item, sourceUrl, hasUnique, sourceItem);
                     }

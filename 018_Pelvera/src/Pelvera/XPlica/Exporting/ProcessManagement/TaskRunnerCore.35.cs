@@ -40,10 +40,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     switch (_columnMappingSettings.MetadataSettings.FolderCreatedDateOptions)
                     {
-                        case SystemDateUpdateOptions.DoNothing:
+                        case SystemDateUpdateOptions.NotApplicable:
                             _folderTimeCreated = DateTime.MinValue;
                             break;
-                        case SystemDateUpdateOptions.MoveOriginalDate:
+                        case SystemDateUpdateOptions.SharePointColumn:
                             ClosedForm mappedField = null;
 
                             // When the mapped system field is found, only the UTC field is filled,
@@ -85,7 +85,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 _folderTimeCreatedUtc = new DateTime(_folderTimeCreated.Ticks, DateTimeKind.Utc);
                             }
                             break;
-                        case SystemDateUpdateOptions.Date:
+                        case SystemDateUpdateOptions.Specified:
                             _folderTimeCreated = DateTime.MinValue;
                             folderTimeCreated = _columnMappingSettings.MetadataSettings.FolderCreatedDate;
 
@@ -113,7 +113,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 isValidFormat = false;
                             }
                             break;
-                        case SystemDateUpdateOptions.ColumnValue:
+                        case SystemDateUpdateOptions.ExternalColumn:
                             _folderTimeCreated = DateTime.MinValue;
                             if (_metadataRow != null)
                             {
@@ -250,10 +250,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     switch (_columnMappingSettings.MetadataSettings.FolderModifiedDateOptions)
                     {
-                        case SystemDateUpdateOptions.DoNothing:
+                        case SystemDateUpdateOptions.NotApplicable:
                             _folderTimeLastModified = DateTime.MinValue;
                             break;
-                        case SystemDateUpdateOptions.MoveOriginalDate:
+                        case SystemDateUpdateOptions.SharePointColumn:
                              ClosedForm mappedField = null;
 
                              // As with the created date, only _folderTimeLastModifiedUtc is set on
@@ -285,7 +285,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 _folderTimeLastModifiedUtc = new DateTime(_folderTimeLastModified.Ticks, DateTimeKind.Utc);
                             }
                             break;
-                        case SystemDateUpdateOptions.Date:
+                        case SystemDateUpdateOptions.Specified:
                             _folderTimeLastModified = DateTime.MinValue;
                             folderModifiedTime = _columnMappingSettings.MetadataSettings.FolderModifiedDate;
 
@@ -307,7 +307,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 isValidFormat = false;
                             }
                             break;
-                        case SystemDateUpdateOptions.ColumnValue:
+                        case SystemDateUpdateOptions.ExternalColumn:
                             _folderTimeLastModified = DateTime.MinValue;
                             if (_metadataRow != null)
                             {
@@ -428,10 +428,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     switch (_columnMappingSettings.MetadataSettings.DiscussionBoardLastUpdatedDateOptions)
                     {
-                        case SystemDateUpdateOptions.DoNothing:
+                        case SystemDateUpdateOptions.NotApplicable:
                             _discussionLastUpdatedTime = DateTime.MinValue;
                             break;
-                        case SystemDateUpdateOptions.MoveOriginalDate:
+                        case SystemDateUpdateOptions.SharePointColumn:
                              ClosedForm mappedField = null;
 
                              if (_listCache.MappedSystemFields.TryGetValue(br.bnp(), out mappedField))
@@ -459,7 +459,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 _discussionLastUpdatedUtc = _discussionLastUpdatedTime;
                             }
                             break;
-                        case SystemDateUpdateOptions.Date:
+                        case SystemDateUpdateOptions.Specified:
                             discussionBoardLastUpdatedDate = _columnMappingSettings.MetadataSettings.DiscussionBoardLastUpdatedDate;
 
                             try
@@ -478,7 +478,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 isValidFormat = false;
                             }
                             break;
-                        case SystemDateUpdateOptions.ColumnValue:
+                        case SystemDateUpdateOptions.ExternalColumn:
                             _discussionLastUpdatedTime = DateTime.MinValue;
                             // The value is cleared first so that a missing row or column leaves no
                             // earlier text behind.
@@ -596,13 +596,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     switch (_columnMappingSettings.MetadataSettings.DiscussionBoardLastUpdatedDateOptions)
                     {
-                        case SystemDateUpdateOptions.DoNothing:
+                        case SystemDateUpdateOptions.NotApplicable:
                             _discussionLastUpdatedTime = DateTime.MinValue;
                             break;
-                        case SystemDateUpdateOptions.MoveOriginalDate:
+                        case SystemDateUpdateOptions.SharePointColumn:
                             _discussionLastUpdatedUtc = _discussionLastUpdatedTime;
                             break;
-                        case SystemDateUpdateOptions.Date:
+                        case SystemDateUpdateOptions.Specified:
                             discussionBoardLastUpdatedDate = _columnMappingSettings.MetadataSettings.DiscussionBoardLastUpdatedDate;
                             // Unlike the other overload, a fixed date is parsed with the lookup
                             // date and time format when one is set. The same text can therefore
@@ -631,7 +631,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 isValidFormat = false;
                             }
                             break;
-                        case SystemDateUpdateOptions.ColumnValue:
+                        case SystemDateUpdateOptions.ExternalColumn:
                             _discussionLastUpdatedTime = DateTime.MinValue;
                             discussionBoardLastUpdatedDate = "";
                             if (_metadataRow != null)

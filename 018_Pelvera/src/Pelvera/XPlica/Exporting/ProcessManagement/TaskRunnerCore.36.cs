@@ -45,14 +45,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     string särrorCreatedDates = "";
                     switch (_columnMappingSettings.MetadataSettings.FileCreatedDateOptions)
                     {
-                        case SystemDateUpdateOptions.Default:
+                        case SystemDateUpdateOptions.NotApplicable:
                             {
                                 // DateTime.MinValue is the value this method leaves in place when
                                 // no date is set.
                                 _fileTimeCreated = DateTime.MinValue;
                                 break;
                             }
-                        case SystemDateUpdateOptions.UseMigrationFileMetadata:
+                        case SystemDateUpdateOptions.SharePointColumn:
                             {
                                 // In this mode the date is read from the source properties table
                                 // through the mapped Created field. The parsed value is written to
@@ -88,7 +88,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 else { _fileTimeCreatedUtc = new DateTime(_fileTimeCreated.Ticks, DateTimeKind.Utc); }
                                 break;
                             }
-                        case SystemDateUpdateOptions.UseACustomValue:
+                        case SystemDateUpdateOptions.Specified:
                             {
                                 _fileTimeCreated = DateTime.MinValue;
                                 // The configured text is kept in errorForCreatedDate so it can be
@@ -118,7 +118,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 break;
                             }
-                        case SystemDateUpdateOptions.UseAFieldValueInTheInputFile:
+                        case SystemDateUpdateOptions.ExternalColumn:
                             {
                                 _fileTimeCreated = DateTime.MinValue;
                                 // Without a metadata row, the date field cannot be looked up, and
@@ -258,12 +258,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     isAlternative = false;
                     switch (_columnMappingSettings.MetadataSettings.FileModifiedDateOptions)
                     {
-                        case SystemDateUpdateOptions.Default:
+                        case SystemDateUpdateOptions.NotApplicable:
                             {
                                 _fileTimeLastModified = DateTime.MinValue;
                                 break;
                             }
-                        case SystemDateUpdateOptions.UseMigrationFileMetadata:
+                        case SystemDateUpdateOptions.SharePointColumn:
                             {
                                 FieldInfoEntity buildIn2 = null;
                                 // This writes a log entry with no arguments whenever the modified
@@ -297,7 +297,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 else { _fileTimeLastModifiedUtc = new DateTime(_fileTimeLastModified.Ticks, DateTimeKind.Utc); ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaText.SystemDateCategory, XPlicaText.SystemDateModifiedCreatedWMessage, new object[] { _fileTimeLastModifiedUtc }); }
                                 break;
                             }
-                        case SystemDateUpdateOptions.UseACustomValue:
+                        case SystemDateUpdateOptions.Specified:
                             {
                                 _fileTimeLastModified = DateTime.MinValue;
                                 errorForModifiedDate = _columnMappingSettings.MetadataSettings.FileModifiedDate;
@@ -320,7 +320,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 break;
                             }
-                        case SystemDateUpdateOptions.UseAFieldValueInTheInputFile:
+                        case SystemDateUpdateOptions.ExternalColumn:
                             {
                                 _fileTimeLastModified = DateTime.MinValue;
                                 if (this._metadataRow != null)
@@ -456,12 +456,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         string särErrorMessage = "";
                         switch (_columnMappingSettings.MetadataSettings.FileCreatedByOptions)
                         {
-                            case SystemUserUpdateOptions.Default:
+                            case SystemUserUpdateOptions.NotApplicable:
                                 {
                                     _fileCreatedBy = "";
                                     break;
                                 }
-                            case SystemUserUpdateOptions.UseMigrationFileMetadata:
+                            case SystemUserUpdateOptions.SharePointColumn:
                                 {
                                     FieldInfoEntity buildIn3 = null;
                                     if (_listCache.MappedSystemFields.TryGetValue(XPlicaText.CreatedBy, out buildIn3))
@@ -492,7 +492,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     }
                                     break;
                                 }
-                            case SystemUserUpdateOptions.UseACustomValue:
+                            case SystemUserUpdateOptions.Specified:
                                 {
                                     _fileCreatedBy = _columnMappingSettings.MetadataSettings.FileCreatedBy;
                                     // For a custom value, the same configured text is passed both
@@ -501,7 +501,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     emailForCreated = _fileCreatedById;
                                     break;
                                 }
-                            case SystemUserUpdateOptions.UseAFieldValueInTheInputFile:
+                            case SystemUserUpdateOptions.ExternalColumn:
                                 {
                                     if (this._metadataRow != null)
                                     {
@@ -608,13 +608,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         switch (_columnMappingSettings.MetadataSettings.FileModifiedByOptions)
                         {
 
-                            case SystemUserUpdateOptions.Default:
+                            case SystemUserUpdateOptions.NotApplicable:
                                 {
                                     _fileModifiedBy = "";
                                     break;
                                 }
 
-                            case SystemUserUpdateOptions.UseMigrationFileMetadata:
+                            case SystemUserUpdateOptions.SharePointColumn:
                                 {
                                     FieldInfoEntity buildIn4 = null;
                                     if (_listCache.MappedSystemFields.TryGetValue(XPlicaText.ModifiedBy, out buildIn4))
@@ -643,14 +643,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     break;
 
                                 }
-                            case SystemUserUpdateOptions.UseACustomValue:
+                            case SystemUserUpdateOptions.Specified:
                                 {
                                     _fileModifiedBy = _columnMappingSettings.MetadataSettings.FileModifiedBy;
                                     _fileModifiedById = GetSystemUserMapping(_fileModifiedBy, false, _fileModifiedBy);
                                     emailForCreated = _fileModifiedById;
                                     break;
                                 }
-                            case SystemUserUpdateOptions.UseAFieldValueInTheInputFile:
+                            case SystemUserUpdateOptions.ExternalColumn:
                                 {
                                     if (this._metadataRow != null)
                                     {

@@ -51,10 +51,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     sUserOption = _columnMappingSettings.MetadataSettings.FolderCreatedByOptions;
                     switch (sUserOption)
                     {
-                        case SystemUserUpdateOptions.SkipAction:
+                        case SystemUserUpdateOptions.NotApplicable:
                             _folderCreatedBy = "";
                             break;
-                        case SystemUserUpdateOptions.RetainSourceValue:
+                        case SystemUserUpdateOptions.SharePointColumn:
                             {
                                 RpcColumn sActualCreatedByCol = null;
                                 // The source value is read from the mapped created-by column in
@@ -80,11 +80,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 break;
                             }
-                        case SystemUserUpdateOptions.SetValueToField:
+                        case SystemUserUpdateOptions.Specified:
                             _folderCreatedBy = _columnMappingSettings.MetadataSettings.FolderCreatedBy;
                             _folderCreatedById = GetSystemUserMapping(_folderCreatedBy, false, _folderCreatedBy);
                             break;
-                        case SystemUserUpdateOptions.OverrideFromMetadata:
+                        case SystemUserUpdateOptions.ExternalColumn:
                             {
                                 if (_metadataRow != null)
                                 {
@@ -183,10 +183,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     sUserOption = _columnMappingSettings.MetadataSettings.FolderModifiedByOptions;
                     switch (sUserOption)
                     {
-                        case SystemUserUpdateOptions.SkipAction:
+                        case SystemUserUpdateOptions.NotApplicable:
                             _folderModifiedBy = "";
                             break;
-                        case SystemUserUpdateOptions.RetainSourceValue:
+                        case SystemUserUpdateOptions.SharePointColumn:
                             {
                                 RpcColumn sActualModifiedByCol = null;
                                 // This mirrors the created-by branch, using the modified-by column
@@ -205,11 +205,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 break;
                             }
-                        case SystemUserUpdateOptions.SetValueToField:
+                        case SystemUserUpdateOptions.Specified:
                             _folderModifiedBy = _columnMappingSettings.MetadataSettings.FolderModifiedBy;
                             _folderModifiedById = GetSystemUserMapping(_folderModifiedBy, false, _folderModifiedBy);
                             break;
-                        case SystemUserUpdateOptions.OverrideFromMetadata:
+                        case SystemUserUpdateOptions.ExternalColumn:
                             {
                                 if (_metadataRow != null)
                                 {

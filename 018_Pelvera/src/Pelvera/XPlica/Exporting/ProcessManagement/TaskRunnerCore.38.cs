@@ -321,18 +321,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 ContentTypeOptions typeOption = _columnMappingSettings.MetadataSettings.FileContentTypeOption;
                 switch (typeOption)
                 {
-                    case ContentTypeOptions.Default:
+                    case ContentTypeOptions.DoNotImport:
                         // If the list has no item content types, _destinationContentType is left
                         // unchanged for this file.
                         if (_destinationList.ItemContentTypesCount() > 0)
                         {
                             _destinationContentType = _destinationList.GetDefaultContentType();
                         } break;
-                    case ContentTypeOptions.SpecificContentType:
+                    case ContentTypeOptions.MapToExisting:
                         AddContentTypeInUsedList(_columnMappingSettings.MetadataSettings.FileContentType, ContentTypeSource.Specific);
                         status = SetContentType(file, _columnMappingSettings.MetadataSettings.FileContentType);
                         break;
-                    case ContentTypeOptions.SourceMetadata:
+                    case ContentTypeOptions.FromSource:
                         XPlicaField field = null;
                         // The content type comes first from the mapped source column. The
                         // ContentTypeId in the properties is used only when that gives nothing and
@@ -374,7 +374,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Constant.TableColumn.taskRunnerCore, "{0} : {1}{2}", "Its metadata source is set to SourceMetadata and its associated content type could not found. Hence, default content type for this item is used", file.GetItemUrl(), "Error Occurred while Assigning SP Content Type.");
                         }
                         break;
-                    case ContentTypeOptions.LookupMetadata:
+                    case ContentTypeOptions.ExternalColumn:
                         if (_metadataRow != null)
                         {
                             if (_metadataTable.Columns.Contains(_columnMappingSettings.MetadataSettings.FileContentType))
@@ -476,17 +476,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     ContentTypeOptions typeOption = _columnMappingSettings.MetadataSettings.FileContentTypeOption;
                     switch (typeOption)
                     {
-                        case ContentTypeOptions.Default:
+                        case ContentTypeOptions.DoNotImport:
                             if (_destinationList.ItemContentTypesCount() > 0)
                             {
                                 _destinationContentType = _destinationList.GetDefaultContentType();
                             }
                             break;
-                        case ContentTypeOptions.SpecificContentType:
+                        case ContentTypeOptions.MapToExisting:
                             AddContentTypeInUsedList(_columnMappingSettings.MetadataSettings.FileContentType, ContentTypeSource.Specific);
                             status = SetContentType(item, _columnMappingSettings.MetadataSettings.FileContentType);
                             break;
-                        case ContentTypeOptions.SourceMetadata:
+                        case ContentTypeOptions.FromSource:
                             XPlicaField field = null;
                             if (_listCache.MappedSystemFields.TryGetValue(Constant.TableColumn.FileContentTypeSourceMetadataColumn, out field))
                             {
@@ -512,7 +512,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Constant.TableColumn.taskRunnerCore, "{0} : {1}{2}", "Its metadata source is set to SourceMetadata and its associated content type could not found. Hence, default content type for this item is used", item.GetItemUrl(), "Error Occurred while Assigning SP Content Type.");
                             }
                             break;
-                        case ContentTypeOptions.LookupMetadata:
+                        case ContentTypeOptions.ExternalColumn:
                             if (_metadataRow != null)
                             {
                                 if (_metadataTable.Columns.Contains(_columnMappingSettings.MetadataSettings.FileContentType))
@@ -593,16 +593,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 ContentTypeOptions typeOption = _columnMappingSettings.MetadataSettings.FolderContentTypeOption;
                 switch (typeOption)
                 {
-                    case ContentTypeOptions.Default:
+                    case ContentTypeOptions.DoNotImport:
                         // The Default option for folders clears the destination content type
                         // without asking the list for its default.
                         _destinationContentType = null;
                         break;
-                    case ContentTypeOptions.SpecificContentType:
+                    case ContentTypeOptions.MapToExisting:
                         AddContentTypeInUsedList(_columnMappingSettings.MetadataSettings.FolderContentType, ContentTypeSource.Specific);
                         status = SetContentType(targetFolder, _columnMappingSettings.MetadataSettings.FolderContentType);
                         break;
-                    case ContentTypeOptions.SourceMetadata:
+                    case ContentTypeOptions.FromSource:
                         if (sourceFolder.Properties != null)
                         {
                             XPlicaField field = null;
@@ -652,7 +652,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Constant.TableColumn.taskRunnerCore, "{0} : {1}{2}", "Its metadata source is set to SourceMetadata and its associated content type could not found. Hence, default content type for this item is used", targetFolder.GetItemUrl(), "Error Occurred while Assigning SP Folder Content Type.");
                         }
                         break;
-                    case ContentTypeOptions.LookupMetadata:
+                    case ContentTypeOptions.ExternalColumn:
                         if (_metadataRow != null)
                         {
                             if (_metadataTable.Columns.Contains(_columnMappingSettings.MetadataSettings.FolderContentType))
@@ -729,23 +729,23 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // Each option overwrites _fileCheckInComment, except SourceMetadata with a mapped
                 // column that has no value, which keeps the previous comment.
-                CheckInCommentOptions asignedValue = _taskSettings.FileOptions.CheckInCommentOption;
+                Model.CheckInCommentOptions asignedValue = _taskSettings.FileOptions.CheckInCommentOption;
                 switch (asignedValue)
                 {
-                    case CheckInCommentOptions.Empty:
+                    case Model.CheckInCommentOptions.DoNotMigrate:
                         _fileCheckInComment = "";
                         break;
-                    case CheckInCommentOptions.FromMap:
+                    case Model.CheckInCommentOptions.FromExternalReferenceFile:
                         // The column is read from the lookup-sheet row. A null row or a missing
                         // column throws; the exception is caught below, and the comment keeps its
                         // earlier value.
                         _fileCheckInComment = _metadataRow[_taskSettings.FileOptions.CheckInComments].ToString();
                         break;
-                    case CheckInCommentOptions.Literal:
+                    case Model.CheckInCommentOptions.Specified:
                         _fileCheckInComment = _taskSettings.FileOptions.CheckInComments;
                         _fileCheckInComment = GetCheckInComments(_fileCheckInComment, false);
                         break;
-                    case CheckInCommentOptions.SourceMetadata:
+                    case Model.CheckInCommentOptions.FromSource:
                         XPlicaField field = null;
                         if (_listCache.MappedSystemFields.TryGetValue(Constant.TableColumn.CheckInCommentSourceMetadataColumn, out field))
                         {
@@ -778,10 +778,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             ApproverCommentOptions asignedValue = _columnMappingSettings.MetadataSettings.FileApproverCommentsOption;
             switch (asignedValue)
             {
-                case ApproverCommentOptions.Empty:
+                case ApproverCommentOptions.DoNotImport:
                     _fileApproverComments = "";
                     break;
-                case ApproverCommentOptions.SourceMetadata:
+                case ApproverCommentOptions.FromSource:
                     XPlicaField field = null;
                     if (_listCache.MappedSystemFields.TryGetValue(Constant.TableColumn.FileApproverCommentMetadataColumn, out field))
                     {
@@ -807,7 +807,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             ApproverCommentOptions asignedValue = _columnMappingSettings.MetadataSettings.FolderApproverCommentsOption;
             switch (asignedValue)
             {
-                case ApproverCommentOptions.SourceMetadata:
+                case ApproverCommentOptions.FromSource:
                     XPlicaField field = null;
                     if (_listCache.MappedSystemFields.TryGetValue(Constant.TableColumn.FolderApproverCommentMetadataColumn, out field))
                     {

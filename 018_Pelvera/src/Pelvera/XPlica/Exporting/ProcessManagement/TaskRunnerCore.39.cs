@@ -39,7 +39,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // Approval status is sent only when the destination list enforces content
                         // approval and the settings do not keep the destination's own value.
                         if (this._destinationList.IsContentApprovalEnabled() &&
-                        this._columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.NotToImportAndUseDestinationValue)
+                        this._columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.DoNotImport)
                         {
                             metadataDetails.UpdateType |= XPlicaListManagement12.SPMetadataUpdateType.UpdateApprovalStatus;
                             metadataDetails.ApprovalStatusType = this._contentApprovalStatus;
@@ -357,7 +357,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 metadataDetails.AllowUnsafeUpdates = this._taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
                 if (this._destinationList.IsContentApprovalEnabled() &&
-                        this._columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.NotToImportAndUseDestinationValue)
+                        this._columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.DoNotImport)
                 {
                     metadataDetails.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
                     metadataDetails.ApprovalStatusType = this._contentApprovalStatus;
@@ -504,7 +504,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     metadataDetails.AllowUnsafeUpdates = this._taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
                     if (this._destinationList.IsContentApprovalEnabled() &&
-                        this._columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.NotToImportAndUseDestinationValue)
+                        this._columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.DoNotImport)
                     {
                         metadataDetails.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
                         metadataDetails.ApprovalStatusType = this._contentApprovalStatus;
@@ -637,7 +637,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // Folders use the folder approval setting and not the file one, but they share
                     // the same approval status and comment.
                     if (this._destinationList.IsContentApprovalEnabled() &&
-                        this._columnMappingSettings.MetadataSettings.FolderContentApprovalStatus != ContentApprovalStatusOptions.NotToImportAndUseDestinationValue)
+                        this._columnMappingSettings.MetadataSettings.FolderContentApprovalStatus != ContentApprovalStatusOptions.DoNotImport)
                     {
                         metadataDetails.UpdateType |= SPMetadataUpdateType.UpdateApprovalStatus;
                         metadataDetails.ApprovalStatusType = this._contentApprovalStatus;

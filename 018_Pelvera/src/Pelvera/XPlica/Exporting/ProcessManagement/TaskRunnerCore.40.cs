@@ -99,7 +99,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 updateDetails.AllowUnsafeUpdates = _taskSettings.Metadata.AllowSP2010ListItemLastVersionSuppressUpdate;
 
-                if (_destinationList.HasApprovalFeature() == true && _columnMappingSettings.MetadataSettings.FolderContentApprovalStatus != ContentApprovalStatusOptions.NoContentApprovalStatus)
+                if (_destinationList.HasApprovalFeature() == true && _columnMappingSettings.MetadataSettings.FolderContentApprovalStatus != Pelvera.XPlica.ContentApprovalStatusOptions.DoNotImport)
                 {
                     updateDetails.UpdateType = updateDetails.UpdateType | SPMetadataUpdateType.UpdateApprovalStatus;
                     updateDetails.ApprovalStatusType = _contentApprovalStatus;
@@ -320,7 +320,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             string details = string.Empty;
             if (isFile == true)
             {
-                if (_columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.NoContentApprovalStatus &&
+                if (_columnMappingSettings.MetadataSettings.FileContentApprovalStatus != Pelvera.XPlica.ContentApprovalStatusOptions.DoNotImport &&
                     (_destinationList.HasApprovalFeature() == false || _x64updater == null || (_x64updater.CanUpdateSystemMetadata == false && _x64updater.CanUpdateSystemMetadataByCsom == false)) &&
                     (_sourceList.HasApprovalFeature() == true && _destinationList.HasApprovalFeature() == false))
                 {
@@ -334,7 +334,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             else
             {
-                if (_columnMappingSettings.MetadataSettings.FolderContentApprovalStatus != ContentApprovalStatusOptions.NoContentApprovalStatus)
+                if (_columnMappingSettings.MetadataSettings.FolderContentApprovalStatus != Pelvera.XPlica.ContentApprovalStatusOptions.DoNotImport)
                 {
                     if (_destinationList.HasApprovalFeature() == false || _x64updater == null || (_x64updater.CanUpdateSystemMetadata == false && _x64updater.CanUpdateSystemMetadataByCsom == false))
                     {
@@ -461,7 +461,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         _columnMappingSettings.MetadataSettings.ImportFileModifiedDate == true || 
                         _columnMappingSettings.MetadataSettings.ImportFileCreatedBy == true || 
                         _columnMappingSettings.MetadataSettings.ImportFileModifiedBy == true || 
-                        _columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.NoContentApprovalStatus || 
+                        _columnMappingSettings.MetadataSettings.FileContentApprovalStatus != Pelvera.XPlica.ContentApprovalStatusOptions.DoNotImport || 
                         _isFilePublishNeeded == true)
                     {
                         // Opens a separate client context for the destination site. The first
@@ -514,10 +514,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     _destinationList.HasFileVersioningFeature() &&
                                     _columnMappingSettings.MetadataSettings.
                                         FileContentApprovalStatus ==
-                                    ContentApprovalStatusOptions.NoContentApprovalStatus)
+                                    Pelvera.XPlica.ContentApprovalStatusOptions.DoNotImport)
                                 {
                                     columnMappingApprovalStatus =
-                                        ContentApprovalStatusOptions.IsDraft;
+                                        ContentApprovalStatusOptions.Draft;
                                     _contentApprovalStatus = SPContentApprovalStatusType.Draft;
                                     isItemPropertiesUpdated = true;
                                 }
@@ -530,7 +530,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     list.EnableModeration = true;
                                     list.Update();
                                     columnMappingApprovalStatus =
-                                        ContentApprovalStatusOptions.IsApproved;
+                                        ContentApprovalStatusOptions.Approved;
                                     _contentApprovalStatus = SPContentApprovalStatusType.Approved;
                                 }
 
@@ -541,9 +541,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     this._destinationList.HasApprovalFeature() &&
                                     ((this._columnMappingSettings.MetadataSettings.
                                           FileContentApprovalStatus !=
-                                      ContentApprovalStatusOptions.NoContentApprovalStatus) ||
+                                      Pelvera.XPlica.ContentApprovalStatusOptions.DoNotImport) ||
                                      (columnMappingApprovalStatus ==
-                                      ContentApprovalStatusOptions.IsDraft)) &&
+                                      ContentApprovalStatusOptions.Draft)) &&
                                     this._contentApprovalStatus !=
                                     SPContentApprovalStatusType.NoStatus)
                                 {
@@ -569,7 +569,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // write would reset its status.
                                 if ((this._destinationList.HasFileVersioningFeature()) &
                                     (columnMappingApprovalStatus !=
-                                     ContentApprovalStatusOptions.NoContentApprovalStatus) &
+                                     ContentApprovalStatusOptions.None) &
                                     (this._contentApprovalStatus !=
                                      SPContentApprovalStatusType.NoStatus) &
                                     (!(this._contentApprovalStatus ==
@@ -773,7 +773,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // asks for a status.
                                 if (_destinationList.HasApprovalFeature() || _isFilePublishNeeded)
                                 {
-                                    if (!isItemPropertiesUpdated && _columnMappingSettings.MetadataSettings.FileContentApprovalStatus != ContentApprovalStatusOptions.NoContentApprovalStatus)
+                                    if (!isItemPropertiesUpdated && _columnMappingSettings.MetadataSettings.FileContentApprovalStatus != Pelvera.XPlica.ContentApprovalStatusOptions.DoNotImport)
                                     {
                                         listItem[SharepointStrings.acr()] = ((int)_contentApprovalStatus);
                                         listItem[SharepointStrings.akv()] = (_contentApprovalStatusComment);

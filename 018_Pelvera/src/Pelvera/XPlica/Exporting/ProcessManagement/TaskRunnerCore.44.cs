@@ -17,6 +17,7 @@ using Pelvera.XPlica.Exporting.publishedLinkService;
 using Pelvera.XPlica.Exporting.RuleGeneratorService14;
 using Pelvera.XPlica.Exporting.SOM;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
+using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -730,7 +730,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 _taskSettings.Metadata.DoNotAllowMetadataPromotion 
                 || _taskSettings.Metadata.ExportSharePointColumns != ExportSharePointColumnsOptions.ExportAllUserDefined 
                 || _taskSettings.Metadata.OverrideSharePointColumns 
-                || _columnMappingSettings.MetadataSettings.FileContentTypeOption != ContentTypeOptions.None 
+                || _columnMappingSettings.MetadataSettings.FileContentTypeOption != ContentTypeOptions.DoNotImport 
                 || _metadataTable != null 
                 || _isDifferentSiteCollection
                 || DoesIncludeAdvancedColumnImport();

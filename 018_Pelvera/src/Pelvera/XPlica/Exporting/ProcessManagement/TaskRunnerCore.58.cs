@@ -170,7 +170,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     // Compared as integers rather than as enum values. This branch uses the week
                     // range, not a single day.
-                    if ((int)_taskSettings.ChangedType == (int)ChangedTypes.ChangedOnToday)
+                    if ((int)_taskSettings.ChangedType == (int)ChangedTypes.Today)
                     {
                         ModifiedValue = Constants.TodayValue;
                         PrepareDateRange(DateRangeEnum.WithinThisWeek, out lastFromDate, out lastToDate);
@@ -419,7 +419,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Overwrite;
                     }
 
-                    if ((int)_taskSettings.ChangedType == (int)ChangedTypes.ChangedOnToday)
+                    if ((int)_taskSettings.ChangedType == (int)ChangedTypes.Today)
                     {
                         ModifiedValue = Constants.TodayValue;
                         PrepareDateRange(DateRangeEnum.WithinThisWeek, out lastFromDate, out lastToDate);

@@ -35,7 +35,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // GetAssociatedPermissionBindings, so the same test is made later, after that
                     // call.
                     if (_taskSettings.PermissionSettings.migratePermissionsRegardLessOfInheritance ==
-                        SPPermissionSettings.PermissionLevel.OnlyForItemsWithUniquePermissions &&
+                        SPPermissionSettings.ListInheritanceOption.MaintainAsInSource &&
                         (int)_sourceList.SharepointSiteVersion >= (int)SharepointVersion.Sp2010 &&
                         !itemHasUniquerole)
                     {
@@ -128,7 +128,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             // already broken inheritance in place with no
                                             // assignments added.
                                             if ((_taskSettings.PermissionSettings.migratePermissionsRegardLessOfInheritance ==
-                                             SPPermissionSettings.PermissionLevel.OnlyForItemsWithUniquePermissions) &&
+                                             SPPermissionSettings.ListInheritanceOption.MaintainAsInSource) &&
                                              !itemHasUniquerole)
                                                 return true;
 
@@ -549,7 +549,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // Checked once per batch, after the call has set itemHasUniquerole. An
                             // inheriting item returns true with nothing written.
                             if ((_taskSettings.PermissionSettings.migratePermissionsRegardLessOfInheritance ==
-                                 SPPermissionSettings.PermissionLevel.OnlyForItemsWithUniquePermissions) &&
+                                 SPPermissionSettings.ListInheritanceOption.MaintainAsInSource) &&
                                 !itemHasUniquerole)
                                 return true;
 

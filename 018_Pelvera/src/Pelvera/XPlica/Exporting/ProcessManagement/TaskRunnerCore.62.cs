@@ -70,7 +70,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             Calculation,
             Migration,
-            Updating
+            Updating,
+            // No stage: the row's status index .2 sets after a page check-in (as .44 sets -1 for an unavailable item).
+            Undefined = -1
         }
 
         /// <summary>
@@ -104,7 +106,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             InCompleteByCancellation,
             CouldntContinue,
             CompleteWithNonfatalErrors,
-            TaskNotStarted
+            TaskNotStarted,
+            // The export climbed to the root object of the source (.44 reports it as complete).
+            RootObjectReached
         }
 
         /// <summary>

@@ -82,7 +82,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     GetUploadFileName(sourceItem.GetName());
 
-                    if (_taskSettings.ItemOptions.ItemAction == ItemActionOptions.Export)
+                    if (_taskSettings.ItemOptions.ItemAction == ItemActionOptions.CreateNew)
                     {
                         return true;
                     }
@@ -178,7 +178,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 // The match is searched recursively through all sub-folders of the
                                 // destination folder, not only its top level.
-                                objTargetItem = destinationFolder.ItemExists(_exportQuery, ref itemType, SPViewScope.SPVS_Recursive);
+                                objTargetItem = destinationFolder.ItemExists(_exportQuery, ref itemType, SPViewScope.Recursive);
 
                                 if (itemType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Item)
                                 {
@@ -318,7 +318,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // initial true.
                 if (PrepareFolderImport(targetFolder, sourceFolder))
                 {
-                    if (_taskSettings.ItemOptions.ItemAction == ItemActionOptions.Export)
+                    if (_taskSettings.ItemOptions.ItemAction == ItemActionOptions.CreateNew)
                     {
                         if (targetFolder.GetItem() != null && targetFolder.GetItem().Exists())
                         {

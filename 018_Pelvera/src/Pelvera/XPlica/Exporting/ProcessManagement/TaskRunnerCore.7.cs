@@ -698,7 +698,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // A list is created only when none exists, either on a destination newer
                         // than 2007 or through a capable updater on a destination that is not
                         // on-premises.
-                        if (((this._destinationWeb.RequestManager.CurrentSite.VersionNumber > SPVersionFamily.SP2007 && this._destinationList == null) && isListCreationReqd) || (this._destinationList == null && isListCreationReqd && _x64updater != null && _x64updater.CanUpdateSystemMetadata && destinationWeb.RequestManager.SharePointType != SharePointType.OnPremises))
+                        if (((this._destinationWeb.RequestManager.CurrentSite.VersionNumber > SPVersionFamily.SP2007 && this._destinationList == null) && isListCreationReqd) || (this._destinationList == null && isListCreationReqd && _x64updater != null && _x64updater.CanUpdateSystemMetadata && destinationWeb.RequestManager.SharePointType != SharePointType.SharePointOnPremise))
                         {
                             _destinationList = this.CreateList(destinationWeb, _sourceList);
                         }

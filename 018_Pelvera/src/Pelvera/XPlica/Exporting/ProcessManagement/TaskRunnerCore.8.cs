@@ -470,14 +470,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             // Whenever views are migrated, existing views are never overwritten, whatever the
             // conflict string says.
-            if (_taskSettings.Metadata.ExportSharePointViews != Model.MetadataSettings.ExportSharePointViewsOption.DoNotMigrate)
+            if (_taskSettings.Metadata.ExportSharePointViews != Model.ExportSharePointViewsOptions.DoNotExport)
             {
                 _taskSettings.Metadata.viewOption = Model.MetadataSettings.ExistingViewSettingsOptions.DontOverwrite;
             }
 
             // Permissions are adjusted only for MigrateAll. Roles and users or groups always
             // receive the same setting.
-            if (_taskSettings.PermissionSettings.option == Model.SPPermissionSettings.permissionOptions.MigrateAll)
+            if (_taskSettings.PermissionSettings.option == Model.SPPermissionSettings.PermissionOption.Migrate)
             {
                 if (existingOptions == Resources.XPlicaStrings.Ignore)
                 {

@@ -559,14 +559,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             get
             {
                 bool bEffectiveAllowWriteStreamBuffering = false;
-                if (_taskSettings.FileOptions.AllowWriteStreamBuffering == Model.FileOptions.TaskBufferingOptions.UseGlobalSetting)
+                if (_taskSettings.FileOptions.AllowWriteStreamBuffering == Model.FileOptions.TaskBufferingOptions.NotConfigured)
                 {
                     switch (_productBufferingSettings.BufferingOption)
                     {
-                        case ProductBufferingSettings.BufferingOptions.False:
+                        case ProductBufferingSettings.BufferingOptions.Disabled:
                             bEffectiveAllowWriteStreamBuffering = false;
                             break;
-                        case ProductBufferingSettings.BufferingOptions.True:
+                        case ProductBufferingSettings.BufferingOptions.Enabled:
                             bEffectiveAllowWriteStreamBuffering = true;
                             break;
                         default:
@@ -600,7 +600,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             get
             {
                 long lEffectiveBufferingMaxSizeKB;
-                if (_taskSettings.FileOptions.AllowWriteStreamBuffering == Model.FileOptions.TaskBufferingOptions.UseGlobalSetting)
+                if (_taskSettings.FileOptions.AllowWriteStreamBuffering == Model.FileOptions.TaskBufferingOptions.NotConfigured)
                 {
                     lEffectiveBufferingMaxSizeKB = _productBufferingSettings.BufferingMaxSizeKB;
                 }

@@ -1,0 +1,118 @@
+// 032's field (SPField), field collection and content type under the names the main version's TaskRunnerCore
+// partials read them by (.17-.19 and .32/.33 set and compile metadata values, .38 checks required fields, .45 walks
+// content type hierarchies, .56 copies list field settings, .26/.57 look fields up). Missing from the first commit;
+// each member hands on to what 032's classes already hold.
+using System;
+using System.Collections.Generic;
+using System.Xml;
+using Pelvera.SharePoint.Remoting;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    internal static class SPFieldMembers
+    {
+        extension(SPField spField)
+        {
+            public string TypeAsString => spField.Type;
+            public Guid Id => spField.ID;
+            public bool IsHidden => spField.Hidden;
+            public bool IsReadOnly => spField.ReadOnlyField;
+            public bool IsPercentType => spField.Percentage;
+
+            /// <summary>The field's validation formula (its schema's Validation element); empty when it has none.</summary>
+            public string ValidationCondition
+            {
+                get
+                {
+                    XmlNode validation = spField.FieldNode != null ? spField.FieldNode.SelectSingleNode("Validation") : null;
+                    return validation != null ? validation.InnerText : string.Empty;
+                }
+            }
+        }
+
+        public static string GetTitle(this SPField field) => field.Title;
+        /// <summary>True for a field of the list's base type (the server's own columns).</summary>
+        public static bool IsSystemReservedField(this SPField field) => field.FromBaseType;
+        /// <summary>The value in the form the field stores it, as the run reports it.</summary>
+        public static string GetActualValue(this SPField field, string value)
+        {
+            string compiledValue = string.Empty;
+            string compiledText = string.Empty;
+            field.GetCompiledValue(value, ref compiledValue, ref compiledText);
+            return compiledValue;
+        }
+        public static Guid GetId(this SPField field) => field.ID;
+        public static string GetDisplayName(this SPField field) => field.DisplayName;
+        public static string GetInternalName(this SPField field) => field.InternalName;
+        // The name a view's FieldRef names the field by.
+        public static string GetName(this SPField field) => field.InternalName;
+        /// <summary>The field's title, else the id of the source it came from.</summary>
+        public static string GetTitleOrSource(this SPField field) => string.IsNullOrEmpty(field.Title) ? field.SourceID : field.Title;
+        /// <summary>The field's schema element, whose attributes .56 compares and copies.</summary>
+        public static XmlElement GetResultantXml(this SPField field) => field.FieldNode;
+        public static void AddXmlAttribute(this SPField field, string name, string value) => field.FieldNode.SetAttribute(name, value);
+        /// <summary>Writes the field's changed schema to the server.</summary>
+        public static bool CommitChanges(this SPField field) => field.Update();
+        public static void SetRequire(this SPField field, bool required) => field.Required = required;
+        public static void SetRequired(this SPField field, bool required) => field.Required = required;
+
+        // The business data (BDC) column's parts.
+        public static string GetBdcFieldName(this SPField field) => field.BdcField;
+        public static string GetSystemInstanceName(this SPField field) => field.LobSystemInstance;
+        public static string GetEntityName(this SPField field) => field.LobEntityName;
+        public static Dictionary<string, string> GetSecondaryFieldNames(this SPField field) => field.BdcSecondaryFields ?? new Dictionary<string, string>();
+
+        /// <summary>
+        /// The value in the form the field stores it (032's GetCompiledValue); returns the warning text, empty when the
+        /// value fits. 032 compiles without the caller's last flag.
+        /// </summary>
+        public static string CompileValue(this SPField field, string value, ref string compiledValue, ref string compiledText, bool flag) => field.GetCompiledValue(value, ref compiledValue, ref compiledText);
+        /// <summary>Checks a value against the field (by compiling it); returns the warning text, empty when it fits.</summary>
+        public static string IsValid(this SPField field, string value, ref string compiledValue, ref string compiledText, bool flag) => field.GetCompiledValue(value, ref compiledValue, ref compiledText);
+    }
+
+    internal static class RemoteFieldMembers
+    {
+        extension(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 remoteField)
+        {
+            /// <summary>The regional settings the field's values are read with: its list's locale, calendar and time zone.</summary>
+            public SPList RegionalSettings => remoteField.Field.ParentList;
+        }
+    }
+
+    internal static class SPFieldCollectionMembers
+    {
+        public static SPField GetField(this SPFieldCollection fields, string internalName) => fields[internalName];
+        public static SPField GetField(this SPFieldCollection fields, Guid id) => fields[id];
+        public static SPField GetByInternalName(this SPFieldCollection fields, string internalName) => fields[internalName];
+        public static SPField GetFieldByInternalName(this SPFieldCollection fields, string internalName) => fields[internalName];
+        public static SPField Item(this SPFieldCollection fields, Guid id) => fields[id];
+        public static SPField GetByTitle(this SPFieldCollection fields, string title) => fields.get_GetByDisplayName(title);
+    }
+
+    internal static class SPContentTypeMembers
+    {
+        extension(SPContentType contentType)
+        {
+            public string Id => contentType.ID;
+            public string ContentTypeName => contentType.Name;
+            /// <summary>The ids of the content type's columns.</summary>
+            public List<string> FieldIds => contentType.AssociatedColumns;
+            /// <summary>True for a document set content type (its id derives from 0x0120D520).</summary>
+            public bool IsDocumentSet => IsDocumentSetId(contentType.ID);
+        }
+
+        private static bool IsDocumentSetId(string id) => id != null && id.StartsWith("0x0120D520", StringComparison.OrdinalIgnoreCase);
+
+        internal static bool HasDocumentSet(SPList list)
+        {
+            foreach (SPContentType contentType in list.ContentTypes)
+            {
+                if (IsDocumentSetId(contentType.ID)) return true;
+            }
+            return false;
+        }
+
+        public static SPContentType GetParent(this SPContentType contentType) => contentType.Parent;
+    }
+}

@@ -1,0 +1,73 @@
+// 032's list (SPList) under the names the main version's TaskRunnerCore partials read it by where they hold it
+// directly (.8's list creation details, .15's folder lists, .30's item lists, .56's list settings, .2/.3's web
+// part lists). Missing from the first commit; each member hands on to a property or method the list already has.
+using System;
+using System.Collections.Generic;
+using Pelvera.SharePoint.Remoting;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    internal static class SPListMembers
+    {
+        /// <summary>The title of a list of the client object model (.12 maps list ids between webs by it).</summary>
+        public static string GetTitle(this Microsoft.SharePoint.Client.List list) => list.Title;
+
+        extension(SPList list)
+        {
+            public int BaseTemplate => list.ServerTemplate;
+            public int TemplateID => list.ServerTemplate;
+            public int BaseTypeID => list.BaseType;
+            public bool ContentTypesEnabled => list.AllowContentTypes;
+            public string DocumentTemplateUrl => list.DocTemplateUrl;
+            public int DraftMajorVersionsLimit => list.MajorWithMinorVersionsLimit;
+            public bool EnableMinorVersions => list.EnableMinorVersion;
+            public bool ForceCheckout => list.RequireCheckOut;
+            public bool RequireModeration => list.EnableModeration;
+            public bool ShowQuickLaunchLink => list.OnQuickLaunch;
+            /// <summary>The entity of an external list (its external data source).</summary>
+            public string ExternalDataSourceName => list.EntityName;
+            public string Url => list.AbsoluteUrl;
+            public string URL => list.AbsoluteUrl;
+            public string ListName => list.Title;
+            public Guid ListId => list.ID;
+            public SPWeb ParentSite => list.ParentWeb;
+            /// <summary>The list's root folder, whose URL the log rows show as the list's base URL.</summary>
+            public SPFolder BaseURL => list.Root;
+            public int ListTemplateLocale => list.Locale;
+            /// <summary>The list's time zone offset in minutes.</summary>
+            public int TimeZoneBias => list.TimeZone;
+
+            /// <summary>True when one of the list's content types is a document set (its id derives from 0x0120D520).</summary>
+            public bool IsDocumentSetLibrary => SPContentTypeMembers.HasDocumentSet(list);
+            public bool DoesContainDocumentSetItems => SPContentTypeMembers.HasDocumentSet(list);
+
+            /// <summary>True when the list holds more items than one operation may touch (the list view threshold).</summary>
+            public bool IsThrottledList => list.MaxItemsPerThrottledOperation > 0 && list.ItemCount > list.MaxItemsPerThrottledOperation;
+        }
+
+        public static bool CanCreateFolder(this SPList list) => list.EnableFolderCreation;
+        public static bool CanForceCheckOut(this SPList list) => list.RequireCheckOut;
+        public static bool CanMinorVersion(this SPList list) => list.EnableMinorVersion;
+        public static bool CanModerate(this SPList list) => list.EnableModeration;
+        public static bool CanVersion(this SPList list) => list.EnableVersioning;
+        public static string GetUrl(this SPList list) => list.AbsoluteUrl;
+        public static SPWeb GetStore(this SPList list) => list.ParentWeb;
+        public static Guid GetGuid(this SPList list) => list.ID;
+        public static int RetrieveBaseType(this SPList list) => list.BaseType;
+        /// <summary>How the list's date values are written (the DateTimeKind number: 1 UTC, 2 local).</summary>
+        public static int RetrieveTimezoneMode(this SPList list) => (int)list.DateTimeMetadataValueKind;
+        public static bool IsVersioningEnabled(this SPList list) => list.EnableVersioning;
+        public static int GetTemplateType(this SPList list) => list.ServerTemplate;
+        /// <summary>The list's form pages (the pages whose web parts .3 migrates).</summary>
+        public static List<string> GetFormPageSWPFiles(this SPList list) => list.GetFormPages();
+
+        // The mask the list's date values are read with, set in halves as on the run's lists (IXPlicaListMembers).
+        public static void SetDateFormat(this SPList list, string format) => IXPlicaListMembers.SetMask(list, format ?? string.Empty, null);
+        public static void SetTimeFormat(this SPList list, string format) => IXPlicaListMembers.SetMask(list, null, format ?? string.Empty);
+        /// <summary>How the list's user values are resolved.</summary>
+        public static void SetAllUserMigrationOption(this SPList list, UserIDQueryType queryType) => list.UserValueType = queryType;
+        /// <summary>Whether new choice values are added to fill-in fields (the task's option, same members as 032's).</summary>
+        public static void SetFillInFieldAppendOption(this SPList list, Model.FillInFieldAppendType option) => list.FillInFieldAppend = (Pelvera.SharePoint.Remoting.FillInFieldAppendType)(int)option;
+    }
+}

@@ -1,0 +1,192 @@
+// Names that the main version's TaskRunnerCore partial files read by their simple name and that the first commit does not
+// hold (they were missing from it): the result and status codes the runner records an action with, the field type names
+// its rules compare with, the file system object type, the log modules and the version parser. They are nested in
+// TaskRunnerCore, where all their callers stand, so that they shadow nothing outside the runner. Codes follow the runner's
+// own literals: an action result below 0 is an error (TaskRunnerCore.60's TrackImportProcess), 1 a success (.24, .25),
+// and a status index is the object kind signed by the outcome (1 web, 2 list, 3 folder, 4 item: .17, .18, .24). Texts are
+// placeholders holding their own name, as in Constants.cs.
+using System;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    public partial class TaskRunnerCore
+    {
+        /// <summary>The column types .57's ValidateDataType and PrepareItemInternalRule compare a rule's type (a string)
+        /// with, in switch cases too: the field type names.</summary>
+        internal static class FieldType
+        {
+            public const string Attachments = nameof(Attachments);
+            public const string Boolean = nameof(Boolean);
+            public const string Calculated = nameof(Calculated);
+            public const string Choice = nameof(Choice);
+            public const string Currency = nameof(Currency);
+            public const string Date = nameof(Date);
+            public const string DateTime = nameof(DateTime);
+            public const string MultiChoice = nameof(MultiChoice);
+            public const string MultiLineText = nameof(MultiLineText);
+            public const string MultiLookup = nameof(MultiLookup);
+            public const string Note = nameof(Note);
+            public const string Number = nameof(Number);
+            public const string Text = nameof(Text);
+            public const string URL = nameof(URL);
+            public const string User = nameof(User);
+            public const string UserMulti = nameof(UserMulti);
+        }
+
+        /// <summary>The type .42 gives the built-in check-out rules it adds to a query (MetadataSubRules takes it as text).</summary>
+        internal static class BuiltInFieldType
+        {
+            public const string Boolean = nameof(Boolean);
+        }
+
+        /// <summary>The action results of .30's folder/item import (as int into _actionResult and _actionStatusIndex).</summary>
+        internal enum ResultStatusIndex
+        {
+            ActionFailed = -1,
+            ActionSucceeded = 1,
+            FolderErrored = -3,
+            FolderSucceeded = 3,
+            ItemErrored = -4,
+            ItemSucceeded = 4
+        }
+
+        /// <summary>The action results .5's permission pass assigns to _actionResult: an error, and the failure to apply a
+        /// role assignment (-5, the code the runner's permission failures carry).</summary>
+        internal static class OperationStatus
+        {
+            public const int Error = -1;
+            public const int Fatal = -5;
+        }
+
+        /// <summary>The results .27 records a group creation with. A group that was not created is reported as
+        /// Overwrite, an error result.</summary>
+        internal enum TaskStatus
+        {
+            Success = 1,
+            Overwrite = -1
+        }
+
+        /// <summary>The results .28 records a user mapping or a list's permission copy with: a failure, and a success
+        /// whose large-list remark is kept.</summary>
+        internal enum ClientActionResult
+        {
+            Unsuccessful = -1,
+            SuccessLargeListError = 1
+        }
+
+        /// <summary>The results .61's folder and item handlers record a failed folder or item creation with.</summary>
+        internal static class ActionResult
+        {
+            public const int ListCreationFailed = -1;
+            public const int ListItemCreationFailed = -1;
+        }
+
+        /// <summary>The status index .61's folder handler records a failed folder with (a folder error).</summary>
+        internal static class ActionStatusIndex
+        {
+            public const int Error = -3;
+        }
+
+        /// <summary>The file system object type .30 sets on the item it creates (0 a file, 1 a folder, as SharePoint's FSObjType).</summary>
+        internal enum SPFileSystemObjectType
+        {
+            File = 0,
+            Folder = 1
+        }
+
+        /// <summary>The internal names of the built-in fields .30 sets on the item it creates.</summary>
+        internal static class SPBuiltInFieldId
+        {
+            public const string Title = nameof(Title);
+            public const string _CopySource_x0020_ = nameof(_CopySource_x0020_);
+        }
+
+        /// <summary>The user ids .21 does not write as a file's author or editor (the system accounts).</summary>
+        internal static class SystemUsers
+        {
+            public const string SYSTEM = nameof(SYSTEM);
+            public const string SYSTEM_Office365 = nameof(SYSTEM_Office365);
+        }
+
+        /// <summary>The log modules .14 writes its trace, error and exception lines under.</summary>
+        internal static class Reporter
+        {
+            public const string DebugLogModule = nameof(DebugLogModule);
+            public const string ErrorLogModule = nameof(ErrorLogModule);
+            public const string ExceptionLogModule = nameof(ExceptionLogModule);
+        }
+
+        /// <summary>The log module .54 writes its errors under.</summary>
+        internal static class LogType
+        {
+            public const string ERROR = nameof(ERROR);
+        }
+
+        /// <summary>The messages .43 logs and the flag text it records for a missing metadata or batch file.</summary>
+        internal static class ResourcestringManager
+        {
+            public const string VA704 = nameof(VA704);
+            public const string VA768 = nameof(VA768);
+            public const string VF73 = nameof(VF73);
+        }
+
+        /// <summary>Reads the version labels of .19's version range (FileOptions.VersionStartRange/EndRange, "1", "2.5", ...)
+        /// as versions, so that they compare by number; a label that is no version reads as 0.0.0.0.</summary>
+        internal static class VersionHelper
+        {
+            public static Version GetVersion(string label)
+            {
+                Version version;
+                string text = (label ?? string.Empty).Trim();
+                if (text.IndexOf('.') < 0)
+                {
+                    text += ".0";
+                }
+                if (!Version.TryParse(text, out version))
+                {
+                    return new Version(0, 0, 0, 0);
+                }
+                // Missing parts count as 0, so that 1.0 and 1.0.0.0 are the same version.
+                return new Version(version.Major, version.Minor, Math.Max(version.Build, 0), Math.Max(version.Revision, 0));
+            }
+        }
+    }
+}
+
+namespace Pelvera.XPlica
+{
+    /// <summary>
+    /// The runner that part 042 starts a task with (Pelvera.XPlica.TaskRunner); of it the first commit holds only the name,
+    /// and TaskRunnerCore.2 reads its nested MigrationState to record a feature's or web part page's migration. The class
+    /// itself (constructor, events) is not written yet: it is partial so that it is completed here.
+    /// </summary>
+    public partial class TaskRunner
+    {
+        public enum MigrationState
+        {
+            Failure = -1,
+            Success = 1,
+            Completed = 1
+        }
+    }
+}
+
+namespace Pelvera.Windows.Application.Logging.Model
+{
+    /// <summary>The level .15 writes its page and link migration log lines at.</summary>
+    public enum CriticalityEnum
+    {
+        Error,
+        Warning
+    }
+
+    /// <summary>The form of the error log .15 writes with (a message, its level, its values): handed to the foundation's
+    /// error log (part 017), the level in the function name's place.</summary>
+    public static class CriticalityLogWriterExtensions
+    {
+        public static bool WriteToLog(this IErrorLogWriter writer, string message, CriticalityEnum criticality, params object[] parameters)
+        {
+            return writer.WriteToLog(message, criticality.ToString(), parameters);
+        }
+    }
+}
