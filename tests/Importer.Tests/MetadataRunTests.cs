@@ -1,0 +1,62 @@
+using System;
+using System.IO;
+using DocumentFormat.OpenXml.Packaging;
+using DocumentFormat.OpenXml.Wordprocessing;
+using Pelvera.DocKIT.Controls;
+using Pelvera.Dockit.Importing.Model;
+using Pelvera.Dockit.Importing.ProcessManagement;
+using Xunit;
+using File = System.IO.File;
+using RunTaskResult = Pelvera.DocKIT.RunTaskResult;
+
+namespace Importer.Tests
+{
+    /// <summary>
+    /// Job 2: the fields of the imported items take their values from a CSV metadata sheet and from the files' document
+    /// properties through the task's column mapping.
+    /// </summary>
+    public class MetadataRunTests : IDisposable
+    {
+        private readonly ImporterSite _site = new ImporterSite();
+
+        public void Dispose()
+        {
+            _site.Dispose();
+        }
+
+        /// <summary>
+        /// Job 2: a batch import whose list of paths is also its metadata sheet: the sheet's DocType column fills the
+        /// field of that name, and the task's column mapping fills DocTitle from the file's Title property.
+        /// </summary>
+        [Fact]
+        public void ImportWithMetadataSheetAndFilePropertiesFillsTheFields()
+        {
+            _site.AddField("<Field Type=\"Text\" DisplayName=\"DocType\" Name=\"DocType\" />");
+            _site.AddField("<Field Type=\"Text\" DisplayName=\"DocTitle\" Name=\"DocTitle\" />");
+            string report = Path.Combine(_site.Source, "report.docx");
+            using (WordprocessingDocument document = WordprocessingDocument.Create(report, DocumentFormat.OpenXml.WordprocessingDocumentType.Document))
+            {
+                document.AddMainDocumentPart().Document = new Document(new Body());
+                document.PackageProperties.Title = "Annual report";
+            }
+            string sheet = Path.Combine(_site.Root, "metadata.csv");
+            File.WriteAllLines(sheet, new[] { StringResource.SourcePathColumnName + "," + StringResource.DestinationUrlColumnName + ",DocType",
+                                              "\"" + report + "\",\"" + _site.LibraryFullUrl + "\",Invoice" });
+            MappingSettings template = MappingSettings.LoadTemplate("Properties");
+            Directory.CreateDirectory(Path.GetDirectoryName(template.MappingSettingsFile));
+            template.ColumnMapping.Columns.Add(new MappingColumns("DocTitle", TaskConstants.FILE_PROPERTY, "Title", ""));
+            template.Save();
+            TaskSettings task = _site.NewTask("Metadata1", TaskTypeValue.ContentImport);
+            task.BatchFile.BatchFileName = sheet;
+            task.MappingMetadata.MetadataFile = sheet;
+            task.MappingMetadata.MetadataOption = MetadataOptions.ImportAll;
+            task.MappingMetadata.TemplateName = "Properties";
+            Assert.True(task.Save(true));
+
+            Assert.Equal(RunTaskResult.Completed, _site.Run("Metadata1", TaskTypeValue.ContentImport));
+
+            Assert.Equal("Invoice", _site.FieldOf(ImporterSite.LibraryUrl + "/report.docx", "DocType"));
+            Assert.Equal("Annual report", _site.FieldOf(ImporterSite.LibraryUrl + "/report.docx", "DocTitle"));
+        }
+    }
+}
