@@ -14,8 +14,8 @@ namespace __n9571a7e38acef1757c493517
         }
 
         // The names 013's metadata writers and column info (ListExport/MetadataStructure.cs) read a column by.
-        /// <summary>Display name (the metadata file's column header).</summary>
-        public string GetColumnName() { return Field.DisplayName; }
+        /// <summary>Internal name: the key of the item's values and of the row's column values, and the metadata file's column header.</summary>
+        public string GetColumnName() { return Field.InternalName; }
         public string GetName() { return Field.DisplayName; }
         /// <summary>Internal name.</summary>
         public string GetFieldName() { return Field.InternalName; }

@@ -11,9 +11,9 @@ using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Csom = Microsoft.SharePoint.Client;
 
-namespace Pelvera.XPlica.Exporting.ProcessManagement
+namespace Pelvera.XPlica.Exporting
 {
-    public static class HttpRequestManagerMembers
+    internal static class HttpRequestManagerMembers
     {
         /// <summary>The switches the runner sets on a connection for the requests that follow.</summary>
         private sealed class RequestModes
@@ -29,6 +29,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public bool Forms;
             public bool IsSite;
             public bool LayoutModeOnly;
+            public bool BatchMode;
             public string CookieStorageFolderPath = string.Empty;
         }
 
@@ -100,6 +101,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static SPWeb GetList(this HttpRequestManager requestManager, string url, ref string fileUrl, Pelvera.Windows.Application.UI.ProcessStatusUpdater updater)
             => requestManager.Connect(url, ref fileUrl, updater);
 
+        /// <summary>The web at the URL, read through this connection (null, with the reason in errorMessage, when it can't be reached).</summary>
+        public static SPWeb GetWeb(this HttpRequestManager requestManager, string url, ref string errorMessage, Pelvera.Windows.Application.UI.ProcessStatusUpdater updater = null)
+        {
+            string fileUrl = string.Empty;
+            SPWeb web = requestManager.Connect(url, ref fileUrl, updater);
+            if (web == null)
+                errorMessage = "The web " + url + " could not be reached.";
+            return web;
+        }
+
         public static ICredentials GetCredentials(this HttpRequestManager requestManager) => requestManager.Credentials;
         public static string GetCurrentIdentityName(this HttpRequestManager requestManager) => CurrentIdentity(requestManager);
         public static string GetCurrentLoggedInUser(this HttpRequestManager requestManager) => CurrentIdentity(requestManager);
@@ -138,9 +149,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static void SetForms(this HttpRequestManager requestManager, bool forms) => Modes(requestManager).Forms = forms;
         public static void SetIsSite(this HttpRequestManager requestManager, bool isSite) => Modes(requestManager).IsSite = isSite;
         public static void ExecuteLayoutModeOnly(this HttpRequestManager requestManager, bool layoutOnly) => Modes(requestManager).LayoutModeOnly = layoutOnly;
+        /// <summary>Item saves are queued and sent together (system data goes out with the save).</summary>
+        public static void SetBatchMode(this HttpRequestManager requestManager, bool batch) => Modes(requestManager).BatchMode = batch;
+        public static bool IsBatchEnabled(this SPWeb web) => web.RequestManager != null && Modes(web.RequestManager).BatchMode;
+
         /// <summary>Keeps the federated sign-in's cookies in the run's folder.</summary>
         public static void SetADFSInformationForAuthenticationOperator(this HttpRequestManager requestManager, string folderPath)
             => Modes(requestManager).CookieStorageFolderPath = folderPath ?? string.Empty;
+
+        extension(ICredentials credentials)
+        {
+            /// <summary>The account's user name (empty for credentials that hold none, such as the default ones).</summary>
+            public string UserName => (credentials as NetworkCredential)?.UserName ?? string.Empty;
+            public string Domain => (credentials as NetworkCredential)?.Domain ?? string.Empty;
+        }
 
         extension(SPVersion version)
         {

@@ -74,6 +74,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 set { list.List.UserValueType = value; }
             }
 
+            /// <summary>The list's fields as the metadata rules read them (RemoteObjectModel's fields of the list).</summary>
+            public __n9571a7e38acef1757c493517.RemoteFieldCollection MetadataFields => list.__nec6e1c77fb34b500939e1aa0();
+
+            /// <summary>The files of the list's root folder.</summary>
+            public SPFileCollection SPFiles => list.List.Root.Files;
+
             /// <summary>The list's fields (032's field collection).</summary>
             public SPFieldCollection SPFields => list.List.Fields;
 
@@ -84,6 +90,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public SPWeb WebDetails => list.List.ParentWeb;
             public SPWeb DestinationSiteSPVFc => list.List.ParentWeb;
             public SPWeb OwnerSiteSettings => list.List.ParentWeb;
+
+            /// <summary>The list's template number (TaskRunnerCore.Names' SPListType).</summary>
+            public int ListType => list.List.ServerTemplate;
 
             /// <summary>The list's root folder.</summary>
             public SPFolder RootFolder => list.List.Root;
@@ -119,6 +128,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>The web's version family (compared with the SharePoint versions by number).</summary>
             public SPVersionFamily SharepointSiteVersion => list.List.ParentWeb.Version.Family;
 
+            /// <summary>The server-relative URL of the list's root folder, the start of the paths it enumerates.</summary>
+            public string ReflectedSourceUrl => list.List.ServerRelativeUrl;
+
             /// <summary>The name a default template row names the list by.</summary>
             public string ReferenceName => list.List.Title;
         }
@@ -132,7 +144,6 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static void SetNTNameQueryType(this IXPlicaList list, UserIDQueryType queryType) => list.List.UserValueType = queryType;
 
         // The list's template number (101 document library, 102 survey, 106 events, 108 discussion board, 117 ...).
-        public static int ListType(this IXPlicaList list) => list.List.ServerTemplate;
         public static int GetBaseTemplateNo(this IXPlicaList list) => list.List.ServerTemplate;
         public static int GetServerTemplate(this IXPlicaList list) => list.List.ServerTemplate;
         public static int GetListTemplatetype(this IXPlicaList list) => list.List.ServerTemplate;
@@ -143,6 +154,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static int GetListType(this IXPlicaList list) => list.List.BaseType;
         public static int DataType(this IXPlicaList list) => list.List.BaseType;
         public static int GetCategory(this IXPlicaList list) => list.List.BaseType;
+        // 1 for a document library, whose values are written through RPC (.19 then names the field by its RPC name).
+        public static int GetUpdateMode(this IXPlicaList list) => list.List.BaseType;
 
         public static bool IsListModerated(this IXPlicaList list) => list.List.EnableModeration;
         public static bool GetContentApprovalSettings(this IXPlicaList list) => list.List.EnableModeration;
@@ -174,6 +187,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static SPWeb GetStore(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb Context(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb GetList_ContainedWeb(this IXPlicaList list) => list.List.ParentWeb;
+        // The repository .38 resolves users through (the destination web when there is no list).
+        public static SPWeb GetRepository(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb GetSiteInfo(this IXPlicaList list) => list.List.ParentWeb.TopRoot;
         public static bool IsPublishingSite(this IXPlicaList list) => list.List.ParentWeb.IsPublishingFeatureActivated();
 
@@ -187,6 +202,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         // The list's folders.
         public static SPFolder GetFolder(this IXPlicaList list, string url) => list.List.GetFolder(url);
         public static SPFolder GetFolderByURL(this IXPlicaList list, string url) => list.List.GetFolder(url);
+        public static SPFolder Retrieve(this IXPlicaList list, string url) => list.List.GetFolder(url);
         /// <summary>The default column values that apply in a folder of the list.</summary>
         public static Dictionary<string, string> GetDefaultColumnValues(this IXPlicaList list, string serverRelativeUrl, SPFolder folder) => list.List.GetDefaultValues(serverRelativeUrl, folder);
         public static Dictionary<string, string> GetDefaultMetadataKeyValue(this IXPlicaList list, string serverRelativeUrl, SPFolder folder) => list.List.GetDefaultValues(serverRelativeUrl, folder);
@@ -205,6 +221,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         // The list's files and folders at a server-relative URL.
         /// <summary>The file at this URL (032's handle, which reports whether the file exists).</summary>
         public static SPFile GetFile(this IXPlicaList list, string fileName, string serverRelativeUrl, bool isNew) => list.List.GetFastFile(fileName, serverRelativeUrl);
+        public static SPFile _GetFile(this IXPlicaList list, string fileName, string serverRelativeUrl, bool isNew) => list.List.GetFastFile(fileName, serverRelativeUrl);
+        /// <summary>The item with this id at this URL (032's handle, whose values the caller sets and updates).</summary>
+        public static SPListItem AddListItem(this IXPlicaList list, string itemName, string serverRelativeUrl, int itemId) => list.List.GetFastItem(itemName, serverRelativeUrl, itemId);
+        public static SPFolder CheckAndCreateDocumentFolder(this IXPlicaList list, string folderName, string serverRelativeUrl, bool createIfMissing) => list.CreateFolder(folderName, serverRelativeUrl, createIfMissing);
         /// <summary>The folder at this URL, created when it does not exist yet.</summary>
         public static SPFolder CreateFolder(this IXPlicaList list, string folderName, string serverRelativeUrl, bool createIfMissing)
         {
@@ -247,6 +267,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static SPFolder CreateNewFolderItem(this IXPlicaList list, System.Xml.XmlNode folderNode) => list.List.GetFolder(folderNode);
         /// <summary>The item whose value in this field (its id) is the one given.</summary>
         public static SPListItem GetItemByItemId(this IXPlicaList list, SPField field, object value) => list.List.GetItemByReference(field, Convert.ToString(value, CultureInfo.InvariantCulture));
+        // The list's document library enumeration (.55): the list itself, which finds the object at a path under its
+        // root folder (ReflectedSourceUrl) through its web.
+        public static IXPlicaList InitiateDocumentLibEnumeration(this IXPlicaList list) => list;
+        public static object EnumerateSourceFolder(this IXPlicaList list, string url, ref RemoteObjectType objectType) => list.List.ParentWeb.GetRemoteObject(url, ref objectType);
         /// <summary>The web object (list, folder, file, item) at a URL, and its kind.</summary>
         public static object GetFolderByRelativeURL(this IXPlicaList list, string url, ref RemoteObjectType objectType) => list.List.ParentWeb.GetRemoteObject(url, ref objectType);
 
@@ -254,7 +278,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// <summary>The destination's user id for a login (the web's user lookup); the ref parameter gets the resolved login.</summary>
         public static string GetUserId(this IXPlicaList list, string login, UserIDQueryType queryType, ref string loginName) => list.List.ParentWeb.QueryUserID(login, queryType, ref loginName);
         /// <summary>The login name of the user with this member id.</summary>
-        public static string ConstructLoginNamefromID(this IXPlicaList list, int memberId) => list.List.ParentWeb.QueryUserName(memberId.ToString(CultureInfo.InvariantCulture));
-        public static string GetUserNameFromRomID(this IXPlicaList list, int memberId) => list.List.ParentWeb.QueryUserName(memberId.ToString(CultureInfo.InvariantCulture));
+        public static string ConstructLoginNamefromID(this IXPlicaList list, string memberId) => list.List.ParentWeb.QueryUserName(memberId);
+        public static string GetUserNameFromRomID(this IXPlicaList list, string memberId) => list.List.ParentWeb.QueryUserName(memberId);
     }
 }

@@ -236,8 +236,9 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement15
         public const string TaskNameVariable = nameof(TaskNameVariable);
         public const string TaskProcessXML = nameof(TaskProcessXML);
         public const string UnExpectedErrorLog = nameof(UnExpectedErrorLog);
-        public const string UrlSeparatorCharacter = nameof(UrlSeparatorCharacter);
-        public const string UrlSepratorCharacterArray = nameof(UrlSepratorCharacterArray);
+        // The URL separator, as a string and as the characters .2 trims off a web URL (their names give their value).
+        public const string UrlSeparatorCharacter = "/";
+        public static readonly char[] UrlSepratorCharacterArray = { '/' };
         public const string Value = nameof(Value);
         public const string Wf = nameof(Wf);
         public const string discardChar = nameof(discardChar);

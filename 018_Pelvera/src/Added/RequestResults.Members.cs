@@ -1,13 +1,13 @@
-// What the engine's request handlers (TaskRunnerCore.cs's inventory handler, .61's folder and item export handlers) read
-// of 032's request results under their names (missing from the first commit): the project file joins their argument
-// types (InventoryCollectCompleteArg, ItemResult) onto InventoryRequestResult and ListItemRequestResult.
+// What the engine's request handlers (TaskRunnerCore.cs's inventory, area, web and item handlers, .61's folder and item
+// export handlers) read of 032's request results under their names (missing from the first commit): the project file
+// joins their argument types (InventoryCollectCompleteArg, ItemResult, ...) onto 032's request results.
 using System.Collections.Generic;
 using System.Xml;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
-    public static class RequestResultMembers
+    internal static class RequestResultMembers
     {
         extension(InventoryRequestResult result)
         {
@@ -19,6 +19,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>The location the node stands under (its parent's URL).</summary>
             public string GetPreText() => result.ParentURL;
             public int GetItemsCount() => result.ItemCount;
+        }
+
+        extension(AreaRequestResult result)
+        {
+            /// <summary>The URL of the web the portal area stands for.</summary>
+            public string GetWebUrl() => result.AreaUrl;
+        }
+
+        extension(WebRequestResult result)
+        {
+            public string GetWebUrl() => result.Url;
         }
 
         extension(ListItemRequestResult result)
@@ -34,6 +45,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// builds a list item or folder from together with its id and URL.</summary>
             public Dictionary<string, string> AttachmentList => result.ListItemAllFieldsText;
             public Dictionary<string, object> DataTable => result.ListItemAllFields;
+            public XmlElement GetListItem() => result.ListItemNode;
+            /// <summary>The number of items the request collects in all (the client object model reports it as ItemCount,
+            /// the web service per batch), as 010's runner reads it.</summary>
+            public int TotalItemsCount => result.ItemCount > 0 ? result.ItemCount : (result.Count > 0 ? result.Count : result.BatchItemCount);
+            /// <summary>The folder the item stands in (the part of its URL before its name), which the log names when the
+            /// item itself can't be.</summary>
+            public string GetParentFolderId()
+                => string.IsNullOrEmpty(result.ItemUrl) || result.ItemUrl.LastIndexOf('/') < 0
+                    ? result.ListUrl
+                    : result.ItemUrl.Substring(0, result.ItemUrl.LastIndexOf('/'));
         }
     }
 }

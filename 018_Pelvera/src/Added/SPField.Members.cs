@@ -18,6 +18,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public bool IsHidden => spField.Hidden;
             public bool IsReadOnly => spField.ReadOnlyField;
             public bool IsPercentType => spField.Percentage;
+            /// <summary>The name a reference column is addressed by (its internal name).</summary>
+            public string ReferenceName => spField.InternalName;
+            /// <summary>The field's internal name, as the RPC property tables are keyed (.37).</summary>
+            public string FieldName => spField.InternalName;
 
             /// <summary>The field's validation formula (its schema's Validation element); empty when it has none.</summary>
             public string ValidationCondition
@@ -42,6 +46,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return compiledValue;
         }
         public static Guid GetId(this SPField field) => field.ID;
+        public static Guid GetID(this SPField field) => field.ID;
+        /// <summary>The lookup field's target list as its schema names it (the List attribute: an id or a URL).</summary>
+        public static string LookupList(this SPField field) => field.FieldNode != null ? field.FieldNode.GetAttribute("List") : string.Empty;
+        /// <summary>A calculated field's value without the result type the list service puts before it ("float;#1.5").</summary>
+        public static string FormatCalculatedValue(this SPField field, string value)
+        {
+            int separator = value != null ? value.IndexOf(";#", StringComparison.Ordinal) : -1;
+            return separator >= 0 ? value.Substring(separator + 2) : value;
+        }
         public static string GetDisplayName(this SPField field) => field.DisplayName;
         public static string GetInternalName(this SPField field) => field.InternalName;
         // The name a view's FieldRef names the field by.
@@ -53,6 +66,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static void AddXmlAttribute(this SPField field, string name, string value) => field.FieldNode.SetAttribute(name, value);
         /// <summary>Writes the field's changed schema to the server.</summary>
         public static bool CommitChanges(this SPField field) => field.Update();
+        /// <summary>Builds the field's local caches of lookup and reference values under this path, where the field needs them.</summary>
+        public static void DownloadLocalFieldCacheData(this SPField field, string localCachePath)
+        {
+            if (field.IsLookupCachingRequired) field.CacheLookupLocally(localCachePath);
+            if (field.IsReferenceCachingRequired) field.CacheReferenceLocally(localCachePath);
+        }
         public static void SetRequire(this SPField field, bool required) => field.Required = required;
         public static void SetRequired(this SPField field, bool required) => field.Required = required;
 
@@ -77,7 +96,19 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             /// <summary>The regional settings the field's values are read with: its list's locale, calendar and time zone.</summary>
             public SPList RegionalSettings => remoteField.Field.ParentList;
+            // The field's internal name, as the RPC property tables are keyed (RpcText.GetRpcInternalName) and the
+            // messages and rule rows name it (.23, .35, .36, .59).
+            public string FieldName => remoteField.Field.InternalName;
+            public string RpcName => remoteField.Field.InternalName;
+            public string MetadataName => remoteField.Field.DisplayName;
+            public string InternalColumnName => remoteField.Field.InternalName;
+            public string FieldType => remoteField.Field.Type;
         }
+
+        // The field as .23 reads a list's column settings.
+        public static bool isRequired(this __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 remoteField) => remoteField.Field.Required;
+        /// <summary>The column's header (its display name).</summary>
+        public static string ExportSettingsColumnHeader(this __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 remoteField) => remoteField.Field.DisplayName;
     }
 
     internal static class SPFieldCollectionMembers
@@ -96,10 +127,34 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             public string Id => contentType.ID;
             public string ContentTypeName => contentType.Name;
+            public string ContentTypeId => contentType.ID;
             /// <summary>The ids of the content type's columns.</summary>
             public List<string> FieldIds => contentType.AssociatedColumns;
             /// <summary>True for a document set content type (its id derives from 0x0120D520).</summary>
             public bool IsDocumentSet => IsDocumentSetId(contentType.ID);
+            /// <summary>The internal names of the content type's required columns.</summary>
+            public List<string> RequiredFieldCollection => contentType.RequiredColumns;
+            /// <summary>The internal names of all the content type's columns (the Name of each field of its schema).</summary>
+            public List<string> FieldInternalNameColl => FieldNames(contentType);
+            public List<string> FieldLinks => FieldNames(contentType);
+        }
+
+        private static List<string> FieldNames(SPContentType contentType)
+        {
+            List<string> names = new List<string>();
+            XmlElement fields = contentType.Xml != null ? contentType.Xml["Fields"] : null;
+            if (fields != null)
+            {
+                foreach (XmlNode field in fields.ChildNodes)
+                {
+                    XmlElement element = field as XmlElement;
+                    if (element != null && element.HasAttribute("Name"))
+                    {
+                        names.Add(element.GetAttribute("Name"));
+                    }
+                }
+            }
+            return names;
         }
 
         private static bool IsDocumentSetId(string id) => id != null && id.StartsWith("0x0120D520", StringComparison.OrdinalIgnoreCase);
@@ -114,5 +169,6 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         public static SPContentType GetParent(this SPContentType contentType) => contentType.Parent;
+        public static string GetContentTypeID(this SPContentType contentType) => contentType.ID;
     }
 }

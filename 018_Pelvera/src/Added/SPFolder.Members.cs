@@ -2,7 +2,7 @@
 // from the first commit): .10, .13, .14, .15, .16, .22, .23, .24, .31, .33, .35, .38, .40, .58, .59, .61, .63 and the
 // request handlers of TaskRunnerCore.cs call these on their source and target folders (ISPFolder, XFolder, IFolder,
 // RemoteFolder, SourceFolder, ..., all joined onto SPFolder in the project file). Each hands on to what SPFolder, its list
-// and web already do.
+// and web already do. .47 reads the web URL of a list's URL (a string) the same way.
 using System;
 using System.Collections;
 using Pelvera.SharePoint.Remoting;
@@ -10,8 +10,22 @@ using Pelvera.SharePoint.Remoting.RequestManagement;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
-    public static class SPFolderMembers
+    internal static class SPFolderMembers
     {
+        /// <summary>The URL of the web a list's URL (a string, .47) lies in: what stands before "/Lists/", or, for a library
+        /// at the web's root, before its last part.</summary>
+        public static string GetWebUrl(this string listUrl)
+        {
+            string url = listUrl.TrimEnd('/');
+            int lists = url.IndexOf("/Lists/", StringComparison.OrdinalIgnoreCase);
+            if (lists >= 0)
+            {
+                return url.Substring(0, lists);
+            }
+            int last = url.LastIndexOf('/');
+            return last > url.IndexOf("//", StringComparison.Ordinal) + 1 ? url.Substring(0, last) : url;
+        }
+
         extension(SPFolder folder)
         {
             public int ItemID => folder.ID;
@@ -19,7 +33,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public string FolderItemProperty => folder.Name;
             /// <summary>The folder's address in the run's log (its absolute URL).</summary>
             public string DocumentID => folder.AbsoluteUrl;
-            public string URL => folder.AbsoluteUrl;
+            public string URL => folder.FolderUrl;
             public string FullPath => folder.FolderUrl;
             public string ServerRelativeUrl => folder.FolderUrl;
             public string ServerRelativeURL => folder.FolderUrl;
@@ -33,6 +47,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public SPFolder Explorer => folder;
             public SPFolder ParentExplorer => folder.ParentFolder;
             public bool IsFolderExists => folder.Exists;
+            public bool IsAvailable => folder.Exists;
             public DateTime DiscussionLastActiveDateTime => folder.DiscussionLastUpdated;
             public SPContentType ContentTypeOb => folder.ContentType;
             /// <summary>The folder's values as the web services return them (their RPC names among them).</summary>

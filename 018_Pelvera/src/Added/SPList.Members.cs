@@ -61,6 +61,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static int GetTemplateType(this SPList list) => list.ServerTemplate;
         /// <summary>The list's form pages (the pages whose web parts .3 migrates).</summary>
         public static List<string> GetFormPageSWPFiles(this SPList list) => list.GetFormPages();
+        public static List<string> RetrieveFormUrlsByContentType(this SPList list) => list.GetFormPages();
+        /// <summary>The web parts of a page of the list's web (the page's web part XML).</summary>
+        public static System.Xml.XmlNode GetFileXmlNode(this SPList list, string pageUrl) => list.GetListViewWebParts(pageUrl);
+        public static System.Xml.XmlNode GetOfflineWebPartXml(this SPList list, string pageUrl) => list.GetListViewWebParts(pageUrl);
+        /// <summary>The file at this URL (032's handle, which reports whether the file exists).</summary>
+        public static SPFile GetFileByName(this SPList list, string fileName, string serverRelativeUrl, bool isNew) => list.GetFastFile(fileName, serverRelativeUrl);
+        public static SPFile GetFileByContentType(this SPList list, string fileName, string serverRelativeUrl, bool isNew) => list.GetFastFile(fileName, serverRelativeUrl);
+        /// <summary>Marks the list as the web's drop-off (media base) library or not.</summary>
+        public static void SetMediaBaseItemProperty(this SPList list, bool isDropOffLibrary) => list.IsDropOffLibrary = isDropOffLibrary;
 
         // The mask the list's date values are read with, set in halves as on the run's lists (IXPlicaListMembers).
         public static void SetDateFormat(this SPList list, string format) => IXPlicaListMembers.SetMask(list, format ?? string.Empty, null);

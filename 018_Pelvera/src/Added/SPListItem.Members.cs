@@ -1,8 +1,8 @@
 // The list item model (part 032's SPListItem) under the names the main version's TaskRunnerCore partials read it by
 // (missing from the first commit): .4, .5, .9, .13, .14, .22, .24, .25, .29, .30, .31, .32, .33, .39, .45, .58, .63 call
 // these on their source and target items (XListItem, SOMListItem, IItem, SourceListItem, XPlicaListItem, RemoteItem, ...,
-// all joined onto SPListItem in the project file). Each hands on to what SPListItem, its list, web and request managers
-// already do.
+// all joined onto SPListItem in the project file), and on the item versions they export (032's SPListItemVersion). Each
+// hands on to what SPListItem, its list, web and request managers already do.
 using System;
 using System.Collections;
 using System.IO;
@@ -19,11 +19,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     public sealed class ObjectMigrationStatus
     {
         public static readonly ObjectMigrationStatus NotRecorded = new ObjectMigrationStatus();
-        public bool Created { get; private set; }
-        public bool Equal { get; private set; }
+        public bool Created { get; }
+        public bool Equal { get; }
     }
 
-    public static class SPListItemMembers
+    internal static class SPListItemMembers
     {
         extension(SPListItem item)
         {
@@ -52,7 +52,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public System.Version VersionID => item.Version;
             /// <summary>The time of the item's current version (.4 hands it to CanExportFile as the version's date).</summary>
             public DateTime VersionLabel => item.TimeModified;
-            /// <summary>The video content type's items (video sets) are exported as files of their own.</summary>
+            /// <summary>Whether the item is of the video content type (.13 hands it on to ImportFolderItem).</summary>
             public bool IsVideoFile => string.Equals(item.ContentTypeName, "Video", StringComparison.OrdinalIgnoreCase);
             /// <summary>Whether the folder the item stands in exists (items of the root folder: the list's).</summary>
             public bool IsFolderExists => item.ParentFolder == null || item.ParentFolder.Exists;
@@ -65,6 +65,32 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public bool FromDateStatus => false;
             public DateTime FromDate => DateTime.MinValue;
             public ObjectMigrationStatus MigrationStatus => ObjectMigrationStatus.NotRecorded;
+
+            public string Path => item.Url;
+            public string DisplayName => item.GetDisplayName();
+
+            /// <summary>The item's latest version (the one with the highest number).</summary>
+            public SPListItemVersion ListItemVersion
+            {
+                get
+                {
+                    SPListItemVersion latest = null;
+                    if (item.Versions != null)
+                    {
+                        foreach (SPListItemVersion version in item.Versions)
+                        {
+                            if (latest == null || version.ID > latest.ID)
+                            {
+                                latest = version;
+                            }
+                        }
+                    }
+                    return latest;
+                }
+            }
+
+            /// <summary>The versions of the item's file (a document library's item).</summary>
+            public SPFileVersionCollection GetAllFileVersions() => item.File()?.FileVersions;
 
             public int GetID() => item.ID;
             public int getUserID() => item.ID;
@@ -169,7 +195,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
             }
 
+            /// <summary>The login of the item's last editor.</summary>
+            public string GetUpdateBy() => item.ModifiedBy;
+            public System.Version CheckInVersion() => item.Version;
+            public string SetValue(string internalName, object value) => item.SetMetadataValue(internalName, Convert.ToString(value));
+            public string MapItemField(string internalName, string value) => item.SetMetadataValue(internalName, value);
+
             public bool Update() => item.UpdateMetadata();
+            public bool Commit() => item.UpdateMetadata();
             public bool Save() => item.UpdateMetadata();
             public bool UpdateListItem() => item.UpdateMetadata();
             /// <summary>Saves the item's values (the batch definition the callers name is the one UpdateMetadata sends).</summary>
@@ -241,6 +274,25 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     handler.OnAssignRole(assignment, (int)RemoteObjectType.ListItem);
                 }
             }
+        }
+            // A version of a list item (032's SPListItemVersion), as .13 and .14 read the versions they export.
+        extension(SPListItemVersion version)
+        {
+            public SPListItem ListItem => version.Item;
+            public System.Version VersionNumber => version.ID;
+            public DateTime VersionCreated => version.Created;
+            public string ContentType => version.ContentTypeName;
+            public string CreatedById => version.AuthorID;
+
+            public SPListItem GetItem() => version.Item;
+            public System.Version GetVersionLabel() => version.ID;
+            public DateTime GetTimeLastModified() => version.Created;
+            /// <summary>The version's author, who is also the one who last changed the item in it.</summary>
+            public string GetModifiedBy() => version.CreatedBy;
+            public string GetCreatedById() => version.AuthorID;
+            public string GetContentType() => version.ContentTypeName;
+            public string GetApprovalStatus() => version.ApprovalStatus;
+            public string GetApproverComments() => version.ApproverComments;
         }
     }
 }

@@ -16,7 +16,7 @@ using XPlicaListManagement14 = Pelvera.XPlica.Exporting.XPlicaListManagement14;
 
 namespace Pelvera.XPlica.Exporting.SOM
 {
-    public class SPMetadataRemoteUpdater : IDisposable
+    public partial class SPMetadataRemoteUpdater : IDisposable
     {
         private SPMetadataUpdaterService _service;
         private XPlicaListManagement14.SPMetadataUpdaterService _service14;

@@ -76,6 +76,11 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         [SoapDocumentMethod(Ns + "UpdateSystemMetadata", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public void UpdateSystemMetadata(string itemUrl, SPMetadataUpdateDetails details) { Invoke("UpdateSystemMetadata", new object[] { itemUrl, details }); }
 
+        // Creates site columns from their schemas on the service's site; answers the errors of the columns that failed.
+        [SoapHeader("SPMetadataUpdaterHeaderValue")]
+        [SoapDocumentMethod(Ns + "CreateSiteColumn", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public string[] CreateSiteColumn(ColumnDetails[] fieldDetails) { return (string[])Invoke("CreateSiteColumn", new object[] { fieldDetails })[0]; }
+
         [SoapHeader("SPMetadataUpdaterHeaderValue")]
         [SoapDocumentMethod(Ns + "UpdateListItemSystemMetadata", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public void UpdateListItemSystemMetadata(string itemUrl, SPMetadataUpdateDetails details) { Invoke("UpdateListItemSystemMetadata", new object[] { itemUrl, details }); }

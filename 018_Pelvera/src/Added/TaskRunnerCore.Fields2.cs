@@ -73,9 +73,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// The form of UpdateRunnerUI that the partials call with the index of the entry in work (TaskRunnerCore.60
         /// holds the form without it, which reports index 0).
         /// </summary>
-        public void UpdateRunnerUI(string status, int index, UIUpdateState state)
+        public void UpdateRunnerUI(string status, long index, UIUpdateState state)
         {
-            this._eventSource.OnTaskRunnerStatusUpdate(status, index, "", "", "", "", "", (int)state);
+            // .23 and .45 hand the index as a long (their counters run past int); the event takes an int.
+            this._eventSource.OnTaskRunnerStatusUpdate(status, (int)index, "", "", "", "", "", (int)state);
         }
     }
 }

@@ -94,6 +94,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             Folder = 1
         }
 
+        /// <summary>The list templates .30 treats apart (the list's template number: ListType, SharePoint's list template ids).</summary>
+        internal static class SPListType
+        {
+            public const int GenericList = 100;
+            public const int Links = 103;
+            public const int DiscussionBoard = 108;
+            public const int IssueTracking = 1100;
+        }
+
         /// <summary>The internal names of the built-in fields .30 sets on the item it creates.</summary>
         internal static class SPBuiltInFieldId
         {
@@ -150,6 +159,19 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 return new Version(version.Major, version.Minor, Math.Max(version.Build, 0), Math.Max(version.Revision, 0));
             }
         }
+    }
+}
+
+namespace Pelvera.XPlica.Exporting
+{
+    /// <summary>The protocol a file's content is read or written through (.10 ReadFile, .12 OpenWriteStream, .22
+    /// GetContentStream): HTTP (Http, the same), HTTP 1.1 and WebDAV.</summary>
+    public enum ApplicationProtocolLayerType
+    {
+        HTTP = 0,
+        Http = HTTP,
+        Http11 = 1,
+        SPDAV = 2
     }
 }
 

@@ -75,3 +75,17 @@ namespace Pelvera.Windows.Application.Logging
         public static string GetValue(this LogCategory category) => category.ToString();
     }
 }
+
+namespace Pelvera.XPlica.Exporting.XPlicaListManagement15
+{
+    /// <summary>
+    /// The kind of a list's root folder, as .32 compares the destination list's RootFolderType with it: a plain list, a
+    /// document library or a form library (XML forms).
+    /// </summary>
+    public enum FolderType
+    {
+        List,
+        DocLib,
+        XMLFormLibrary
+    }
+}

@@ -135,7 +135,7 @@ namespace Pelvera.XPlica.Exporting.Model
         /// operator and value are the text after br.abs(). Outputs that are not reached keep their
         /// incoming values, and every error is logged instead of thrown.
         /// </summary>
-        public static void GetCAMLProperties(string rule, ref string relation, ref string fieldName, ref string fieldType, ref string fieldValue, ref string operatorName, Pelvera.XPlica.Exporting.XPlicaListManagement.ListColumnPropertyCollection fieldCollection)
+        public static void GetCAMLProperties(string rule, ref string relation, ref string fieldName, ref string fieldType, ref string fieldValue, ref string operatorName, System.Collections.Generic.IEnumerable<SPField> fieldCollection)
         {
             try
             {
@@ -181,7 +181,7 @@ namespace Pelvera.XPlica.Exporting.Model
 
                 // Matches the internal name first, then the display name, case-insensitively. When
                 // nothing matches, fieldName and fieldType keep their incoming values.
-                foreach (Pelvera.XPlica.Exporting.XPlicaListManagement.ListColumnProperty fieldItem in fieldCollection)
+                foreach (SPField fieldItem in fieldCollection)
                 {
                     if (string.Equals(fieldItem.InternalName, leftStatement, StringComparison.InvariantCultureIgnoreCase))
                     {
@@ -519,7 +519,7 @@ namespace Pelvera.XPlica.Exporting.Model
             set { _timeZone = value; }
         }
 
-        public static Pelvera.XPlica.Exporting.XPlicaListManagement.SPWeb sourceWeb
+        public static SPWeb sourceWeb
         {
             get; set;
         }

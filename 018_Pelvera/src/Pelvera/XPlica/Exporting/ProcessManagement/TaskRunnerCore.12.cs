@@ -41,7 +41,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 // When the .asp file does not exist in the target, nothing is rewritten and the
                 // method still returns true.
-                if (destinationFile.Exists())
+                if (destinationFile.Exists)
                 {
                     var fileContent = OpenWorkflowFile(destinationFile, targetList);
 

@@ -47,7 +47,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 // A file that does not exist at the destination gets no status change and still
                 // counts as a success.
-                if (destinationFile.Exists())
+                if (destinationFile.Exists)
                 {
                     // Clears the action tracking fields so that a failure reported in finally
                     // describes this check-in or check-out, not the upload step before it.
@@ -62,7 +62,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                             // Already in the wanted state, so no call is made; the return still
                             // passes through finally, which disposes the file.
-                            if (destinationFile.IsCheckedOut())
+                            if (destinationFile.IsCheckedOut)
                                 return;
 
                             isSuccess = CheckOut(destinationFile);
@@ -72,7 +72,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                             // Only a checked-out file can be checked in; a file that is not
                             // checked out is left as it is.
-                            if (!destinationFile.IsCheckedOut())
+                            if (!destinationFile.IsCheckedOut)
                                 return;
 
                             isSuccess = CheckIn(destinationFile);
@@ -313,7 +313,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 _totalSize += _fileSize;
                 if (attachmentStream != null)
                 {
-                    if (destinationItem != null && destinationItem.Exists())
+                    if (destinationItem != null && destinationItem.Exists)
                     {
                         // Only the part after the last separator is used as the attachment name.
                         AddAttachment(attachmentStream, destinationItem, attachmentPath.Substring(attachmentPath.LastIndexOf(XPlicaListManagement15.br.ϊ()) + 1));

@@ -231,7 +231,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     if (isCreated)
                     {
                         // 6.6.7.3: Bug fixed, to update the folder only if older versions is larger than source if overwrite is enabled
-                        if (destinationItem != null && destinationItem.Exists()
+                        if (destinationItem != null && destinationItem.Exists
                             && _isSinceLastUpdateUsed)
                         {
                             bool isSourceVersionLargeLocal = false;
@@ -279,7 +279,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         else if (
                             (destinationItem != null)
-                            && (destinationItem.Exists())
+                            && (destinationItem.Exists)
                             && (_taskSettings.ItemOptions.ItemAction == ItemActionOptions.Update)
                             && (_taskSettings.IncrementalMode == IncrementalModes.SinceLastMigration)
                             )
@@ -324,7 +324,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // REdo Support
                 if (_isElligleForItemDelete
                     && destinationItem != null
-                    && destinationItem.Exists()
+                    && destinationItem.Exists
                     )
                 {
                     // Redo resets the existing target only for library files; any other model is

@@ -530,7 +530,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // Reading IsContentApprovalEnabled may throw on the source list; in that case the
                 // settings are left unchanged and only a log entry is written.
-                if (_sourceList.IsContentApprovalEnabled)
+                if (_sourceList.IsContentApprovalEnabled())
                 {
                     _columnMappingSettings.MetadataSettings.FileContentApprovalStatus = ContentApprovalStatusOptions.FromSource;
                     _columnMappingSettings.MetadataSettings.FileApproverCommentsOption = ApproverCommentOptions.FromSource;

@@ -207,7 +207,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
       // Visible lists go through. Hidden lists with base template 116 or 123 also go through, but
       // only when their master page or theme option is None.
-      if (!sourceList.Hidden || sourceList.BaseTemplate == 116 && this._taskSettings.WebPageOption.MasterPageOption == Pelvera.XPlica.Exporting.MasterPageOption.None || sourceList.BaseTemplate == 123 && this._taskSettings.WebPageOption.ThemeOption == Pelvera.XPlica.Exporting.ThemeOption.None)
+      if (!sourceList.Hidden || sourceList.BaseTemplate == 116 && this._taskSettings.WebPageOption.MasterPageOption == Model.WebPageOptions.MasterPageOptions.DoNotMigrate || sourceList.BaseTemplate == 123 && this._taskSettings.WebPageOption.ThemeOption == Model.WebPageOptions.ThemeOptions.DoNotMigrate)
       {
         if (this._taskSettings.SiteOptions.ImportList)
         {
@@ -218,7 +218,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
           ProcessList(sourceList, destinationWeb, sourceWeb, doesWebCreated, true);
         }
-        else if ((sourceList.BaseTemplate == 116 && this._taskSettings.WebPageOption.MasterPageOption == Pelvera.XPlica.Exporting.MasterPageOption.None) || (sourceList.BaseTemplate == 123 && this._taskSettings.WebPageOption.ThemeOption == Pelvera.XPlica.Exporting.ThemeOption.None))
+        else if ((sourceList.BaseTemplate == 116 && this._taskSettings.WebPageOption.MasterPageOption == Model.WebPageOptions.MasterPageOptions.DoNotMigrate) || (sourceList.BaseTemplate == 123 && this._taskSettings.WebPageOption.ThemeOption == Model.WebPageOptions.ThemeOptions.DoNotMigrate))
         {
           this.EnumerateLookUpListForHidden(sourceList, sourceWeb, destinationWeb, doesWebCreated);
           ProcessList(sourceList, destinationWeb, sourceWeb, doesWebCreated, true);

@@ -526,7 +526,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 var lookUpColumns = from SPField f in hiddenList.GetFields().Cast<SPField>()
                                     where
-                                      (string.Equals(f.Type(), XPlicaListManagement15.r.bda(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(f.Type(), XPlicaListManagement15.r.bdc(), StringComparison.InvariantCultureIgnoreCase))
+                                      (string.Equals(f.Type, XPlicaListManagement15.r.bda(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(f.Type, XPlicaListManagement15.r.bdc(), StringComparison.InvariantCultureIgnoreCase))
                                       && !f.IsSystemReservedField()
                                     select f;
                 // Distinct here uses the field objects' default equality. Duplicates with the same

@@ -489,7 +489,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 					// ListItemUpdate takes the raw value. Every other update type gets the value
 					// with a leading colon.
-					if (typeof(Pelvera.XPlica.Exporting.XPlicaListManagement15.ListItemUpdate).Equals(((object)remoteObject).GetType()))
+					if (typeof(Pelvera.SharePoint.Remoting.SPListItem).Equals(((object)remoteObject).GetType()))
 					{
 						value = compiledValue;
 					}
@@ -515,7 +515,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						{
 							//Business data processing (Prefix with LOB or MMSLink or NLB
 							compiledValue = secondaryValue.SecondaryBdcFieldValue;
-							if (typeof(Pelvera.XPlica.Exporting.XPlicaListManagement15.ListItemUpdate).Equals(((object)remoteObject).GetType()))
+							if (typeof(Pelvera.SharePoint.Remoting.SPListItem).Equals(((object)remoteObject).GetType()))
 							{
 								value = compiledValue;
 							}
@@ -587,17 +587,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		{
 			// Dispatch is by exact runtime type. Any other type, including a subclass of these
 			// three, is ignored without writing a value.
-			if (typeof(Pelvera.XPlica.Exporting.XPlicaListManagement15.DocIDUpdate).Equals(((object)remoteObject).GetType()))
+			if (typeof(Pelvera.SharePoint.Remoting.SPFile).Equals(((object)remoteObject).GetType()))
 			{
-				((Pelvera.XPlica.Exporting.XPlicaListManagement15.DocIDUpdate)remoteObject).SetFieldValue(internalName, compiledValue);
+				((Pelvera.SharePoint.Remoting.SPFile)remoteObject).SetFieldValue(internalName, compiledValue);
 			}
-			else if (typeof(Pelvera.XPlica.Exporting.XPlicaListManagement15.FolderUpdate).Equals(((object)remoteObject).GetType()))
+			else if (typeof(Pelvera.SharePoint.Remoting.SPFolder).Equals(((object)remoteObject).GetType()))
 			{
-				((Pelvera.XPlica.Exporting.XPlicaListManagement15.FolderUpdate)remoteObject).SetFieldValue(internalName, compiledValue);
+				((Pelvera.SharePoint.Remoting.SPFolder)remoteObject).SetFieldValue(internalName, compiledValue);
 			}
-			else if (typeof(Pelvera.XPlica.Exporting.XPlicaListManagement15.ListItemUpdate).Equals(((object)remoteObject).GetType()))
+			else if (typeof(Pelvera.SharePoint.Remoting.SPListItem).Equals(((object)remoteObject).GetType()))
 			{
-				((Pelvera.XPlica.Exporting.XPlicaListManagement15.ListItemUpdate)remoteObject).SetFieldValue(internalName, compiledValue);
+				((Pelvera.SharePoint.Remoting.SPListItem)remoteObject).SetFieldValue(internalName, compiledValue);
 			}
 		}
 

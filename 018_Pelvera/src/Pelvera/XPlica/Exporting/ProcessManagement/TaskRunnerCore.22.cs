@@ -461,7 +461,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // separator. A shorter folder URL would make Substring throw, and the outer
                     // catch would handle it.
                     string uniqueIdOfSourceLibrary = finalDestinationFolder.Substring(core2.DestinationSiteSPVFc.SiteUrl.Length + 1) + @"/" + sourceFileName;
-                    resultFile = core2.UploadFile(sourceFileName, core.RelativeUrl() + @"/" + sourceFileName, true);
+                    resultFile = core2.UploadFile(sourceFileName, core.RelativeUrl + @"/" + sourceFileName, true);
                 }
                 else
                 {

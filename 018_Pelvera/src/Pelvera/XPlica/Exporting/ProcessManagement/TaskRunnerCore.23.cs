@@ -41,7 +41,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // All conditions must hold: the column is required, is linked to the
                         // destination content type, has no source header and is not among the
                         // cached fields.
-                        if (fieldSettings != null && fieldSettings.isRequired() && _destinationContentType.FieldLinks.Contains(fieldSettings.InternalColumnName())
+                        if (fieldSettings != null && fieldSettings.isRequired() && _destinationContentType.FieldLinks.Contains(fieldSettings.InternalColumnName)
                             && fieldSettings.SourceColumnHeader() == string.Empty && !this._listCache.AllFields.ContainsValue(fieldSettings))
                         {
                             this._isMandatoryMetadataError = true;
@@ -100,7 +100,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // same source internal name. Only unmatched columns receive a default.
                             foreach (DocumentLibraryColumnSettings fieldSourceSettings in this._listCache.AllFields.Values)
                             {
-                                if (fieldDestSettings.InternalColumnName() == fieldSourceSettings.SourceInternalColumnName())
+                                if (fieldDestSettings.InternalColumnName == fieldSourceSettings.SourceInternalColumnName())
                                 {
                                     found = true;
                                     break;
@@ -115,16 +115,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // BuildSPMetadataHandlerSettings. All other types use the
                                     // field-type value.
                                     if (_destinationList.GetFileFolderObjectType() == 1)
-                                        folder.AddFileMetadata(fieldDestSettings.InternalColumnName(), re);
+                                        folder.AddFileMetadata(fieldDestSettings.InternalColumnName, re);
                                     else
-                                        folder.AddFileMetadata(fieldDestSettings.InternalColumnName(), FieldType);
+                                        folder.AddFileMetadata(fieldDestSettings.InternalColumnName, FieldType);
                                 }
                                 else
                                 {
                                     if (_destinationList.GetFileFolderObjectType() == 1)
-                                        folder.AddDirectoryMetadata(fieldDestSettings.InternalColumnName(), re);
+                                        folder.AddDirectoryMetadata(fieldDestSettings.InternalColumnName, re);
                                     else
-                                        folder.AddDirectoryMetadata(fieldDestSettings.InternalColumnName(), FieldType);
+                                        folder.AddDirectoryMetadata(fieldDestSettings.InternalColumnName, FieldType);
                                 }   
                             }
                         }
@@ -180,10 +180,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // Keep uses the mapped name property only when it has a value and
                                 // its export header differs from the default header. Otherwise
                                 // _newName is left unchanged.
-                                if (fileName != null && _propertiesTable[RpcText.GetRpcInternalName(fileName.InternalColumnName())] != null
+                                if (fileName != null && _propertiesTable[RpcText.GetRpcInternalName(fileName.InternalColumnName)] != null
                                     && fileName.ExportSettingsColumnHeader() != VWAXPlicaListManagement15.br.pg())
                                 {
-                                    this._newName = _propertiesTable[RpcText.GetRpcInternalName(fileName.InternalColumnName())].ToString();
+                                    this._newName = _propertiesTable[RpcText.GetRpcInternalName(fileName.InternalColumnName)].ToString();
                                 }
                             }
                             else
@@ -245,10 +245,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 // The header is compared with the same constant used on the file
                                 // path.
-                                if (folderName != null && _propertiesTable[RpcText.GetRpcInternalName(folderName.InternalColumnName())] != null
+                                if (folderName != null && _propertiesTable[RpcText.GetRpcInternalName(folderName.InternalColumnName)] != null
                                     && folderName.ExportSettingsColumnHeader() != VWAXPlicaListManagement15.br.pg())
                                 {
-                                    this._newName = _propertiesTable[RpcText.GetRpcInternalName(folderName.InternalColumnName())].ToString();
+                                    this._newName = _propertiesTable[RpcText.GetRpcInternalName(folderName.InternalColumnName)].ToString();
                                 }
                             }
                             else
@@ -535,7 +535,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         string customMasterUri = null;
                                         string kwUrl = "";
 
-                                        if (_taskSettings.WebPageOption.MasterPageOption == Model.WebPageMetadataOption.Migrate)
+                                        if (_taskSettings.WebPageOption.MasterPageOption == Model.WebPageOptions.MasterPageOptions.Migrate)
                                         {
                                             // Master page URLs are rebased from the source web's
                                             // path to the new web's path. For example,
@@ -549,7 +549,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             fontSchemaUriForList = sourceWeb.GetSiteCustomMasterUrl().Replace(fromPathForMaster, toPathForMaster);
                                         }
 
-                                        if (_taskSettings.WebPageOption.ThemeOption == Model.WebPageMetadataOption.Migrate)
+                                        if (_taskSettings.WebPageOption.ThemeOption == Model.WebPageOptions.ThemeOptions.Migrate)
                                         {
                                             string fromPathForTheme = new Uri(sourceWeb.GetSiteCollectionUrl()).AbsolutePath;
                                             string toPathForTheme = new Uri(destination.GetSiteCollectionUrl()).AbsolutePath;

@@ -51,7 +51,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     if (_taskSettings.Webparts.optionType == WebpartOptionsType.List ||
                             _taskSettings.Webparts.optionType == WebpartOptionsType.Both)
                     {
-                        if (_taskSettings.Webparts.listViewWebparts == RequestOption.Yes)
+                        if (_taskSettings.Webparts.listViewWebparts == WebpartOptions.Migrate)
                         {
                             try
                             {
@@ -290,7 +290,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 
                         #region Form Page Webpart
-                        if (_taskSettings.Webparts.formWebparts == RequestOption.Yes)
+                        if (_taskSettings.Webparts.formWebparts == WebpartOptions.Migrate)
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(LogCategory.Exporting, SeverityLevel.Error, XPlicaSR.LS_FormsWebParts_Export_Start);
 
@@ -417,7 +417,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         #endregion Form Page WebPart
 
                         #region File WebParts(Publishing and Wiki)
-                        if (_taskSettings.Webparts.pageWebparts == RequestOption.Yes)
+                        if (_taskSettings.Webparts.pageWebparts == WebpartOptions.Migrate)
                         {
                             _actionName = XPlicaSR.WU_File_WebParts;
                             UpdateRunnerUI(_actionName, _index, UIUpdateState.Migration);
@@ -453,7 +453,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         _isFilePublishNeeded = item.IsFilePublishNeeded;
 
 
-                                        if (sourceFile != null && sourceFile.Exists())
+                                        if (sourceFile != null && sourceFile.Exists)
                                         {
                                             bool isPublishing = sourceFile.IsPublishingPage();
                                             string approvedPageLayout = string.Empty;

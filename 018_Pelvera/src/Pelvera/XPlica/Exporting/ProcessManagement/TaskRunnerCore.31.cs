@@ -60,7 +60,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                         // Link lists get the source item name written into this field before the
                         // first save.
-                        if (_destinationList.BaseTemplate() == (int)ListTemplateType.Links)
+                        if (_destinationList.BaseTemplate == (int)ListTemplateType.Links)
                         {
                             targetItem.SetFieldValue(XPlicaListManagement15.br.aci(), _actionSourceItemName);
                         }
@@ -101,7 +101,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         if (IsRomWSAccessible && _destinationList.Context().Version().GetVersionFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPVersionFamily_Online)
                         {
                             targetItem.RemoveFieldValue(XPlicaListManagement15.br.md());
-                            if (targetItem != null && (_destinationList.BaseTemplate() == (int)ListTemplateType.DiscussionBoard || _destinationList.BaseTemplate() == (int)ListTemplateType.Links))
+                            if (targetItem != null && (_destinationList.BaseTemplate == (int)ListTemplateType.DiscussionBoard || _destinationList.BaseTemplate == (int)ListTemplateType.Links))
                             {
                                 _x64updater.UpdateListItem(targetItem, true);
                             }
@@ -139,13 +139,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     else
                     {
 
-                        _actionDestinationFileVersion = targetItem.Version().ToString();
-                        _actionDestinationBaseURL = targetItem.File().ServerRelativeUrl();
+                        _actionDestinationFileVersion = targetItem.Version.ToString();
+                        _actionDestinationBaseURL = targetItem.File().ServerRelativeUrl;
                         _actionResult = 1;
 
                         // The folder path is built from the destination folder URL, a separator
                         // and the item title. The title must therefore be read after the save.
-                        targetFolder = _destinationList.AddFolder(destinationFolder.Url() + XPlicaListManagement15.br.ϊ() + targetItem.Title());
+                        targetFolder = _destinationList.AddFolder(destinationFolder.FolderUrl + XPlicaListManagement15.br.ϊ() + targetItem.Title);
                         UpdateNavigationLink(_sourceList.Context(), _destinationList.Context(), absoluteSourceFilePath, targetItem.ServerRelativeUrl());
 
                         _actionDestinationItemName = GetItemName(targetItem);
@@ -290,7 +290,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 item.RemoveFieldValue(XPlicaListManagement15.br.bph());
                                 item.ResetStatus();
                                 bool metadataUpdate = UpdateMetadataValues(item, sourceItem, absoluteSourceFilePath, hasUnique, false, out _actionDestinationFileVersion, out _actionFileSize, out metadataRemarks);
-                                newTitle = item.Title();
+                                newTitle = item.Title;
                                 item.ResetStatus();
                                 // Two things lead to the first branch: a successful metadata
                                 // update, and the Overwrite option. Every other case, including a
@@ -299,7 +299,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 if (metadataUpdate && _taskSettings.ItemOptions.Option == Pelvera.XPlica.Exporting.Model.ItemOptions.ExistingItemSettingsOptions.Overwrite)
                                 {
                                     _actionRemarks = "";
-                                    _actionDestinationBaseURL = item.File().ServerRelativeUrl();
+                                    _actionDestinationBaseURL = item.File().ServerRelativeUrl;
                                     _exportedSize += _fileSize;
                                     _fileVersionsExported++;
                                     try
@@ -308,7 +308,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         // this title is marked as existing, so that later lookups
                                         // can resolve to it. A failure here is logged only and
                                         // does not change the outcome.
-                                        if (_sourceList.BaseTemplate() == (int)ListTemplateType.IssueTracking)
+                                        if (_sourceList.BaseTemplate == (int)ListTemplateType.IssueTracking)
                                         {
                                             IEnumerable<SelfLookupHandler> handlers =
                                                 from SelfLookupHandler hdlr in _selfLookupHandler
@@ -363,14 +363,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         }
                                     }
 
-                                    _actionDestinationItemName = item.Title();
-                                    _actionDestinationBaseURL = item.File().ServerRelativeUrl();
+                                    _actionDestinationItemName = item.Title;
+                                    _actionDestinationBaseURL = item.File().ServerRelativeUrl;
                                     _actionResult = 1;
                                     _exportedSize += _fileSize;
                                     _fileVersionsExported++;
                                     try
                                     {
-                                        if (_sourceList.BaseTemplate() == (int)ListTemplateType.IssueTracking)
+                                        if (_sourceList.BaseTemplate == (int)ListTemplateType.IssueTracking)
                                         {
                                             IEnumerable<SelfLookupHandler> handlers =
                                                 from SelfLookupHandler hdlr in _selfLookupHandler
@@ -405,7 +405,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // The name and version are read even after an exception, so that
                                 // the log shows the destination state.
                                 _actionDestinationItemName = GetItemName(item);
-                                _actionDestinationFileVersion = item.Version().ToString();
+                                _actionDestinationFileVersion = item.Version.ToString();
                             }
 
 
@@ -596,7 +596,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                                     _actionStatus = XPlicaListManagement15.br.bqh();
                                     _actionDestination = item.ServerRelativeUrl();
-                                    _actionDestinationBaseURL = item.File().ServerRelativeUrl();
+                                    _actionDestinationBaseURL = item.File().ServerRelativeUrl;
                                     _actionResult = 1;
                                     _exportedSize += _fileSize;
                                     _fileVersionsExported++;
@@ -609,13 +609,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                                     if (IsRomWSAccessible)
                                     {
-                                        targetFolder = _destinationList.AddFolder(destinationFolder.Url() + XPlicaListManagement15.br.ϊ() + _fileName);
+                                        targetFolder = _destinationList.AddFolder(destinationFolder.FolderUrl + XPlicaListManagement15.br.ϊ() + _fileName);
                                     }
 
                                     _actionStatusIndex = 3;
                                     _actionStatus = XPlicaListManagement15.br.bqi();
                                     _actionDestination = item.ServerRelativeUrl();
-                                    _actionDestinationBaseURL = item.File().ServerRelativeUrl();
+                                    _actionDestinationBaseURL = item.File().ServerRelativeUrl;
                                     _actionResult = 1;
                                     _exportedSize += _fileSize;
                                     _fileVersionsExported++;
@@ -639,7 +639,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // The status is reset even when the metadata update throws, so
                                 // that the next item starts clean.
                                 item.ResetStatus();
-                                _actionDestinationFileVersion = item.Version().ToString();
+                                _actionDestinationFileVersion = item.Version.ToString();
                             }
 
 
@@ -808,8 +808,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // The source file status is mapped with the list history taken into
                             // account. The comment text is then built from the status that
                             // results.
-                            _contentApprovalStatusErrorDescription = SetContentApprovalStatus(_fileApprovalStatus, false, item.ParentList().History());
-                            comment = GetApprovalText(_contentApprovalStatus, item.ParentList().History());
+                            _contentApprovalStatusErrorDescription = SetContentApprovalStatus(_fileApprovalStatus, false, item.ParentList.History());
+                            comment = GetApprovalText(_contentApprovalStatus, item.ParentList.History());
                             ReplaceContentApprovalCommentMacro(comment);
                             break;
                         }
@@ -817,7 +817,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         {
                             _contentApprovalStatusErrorDescription = "";
                             _contentApprovalStatus = _columnMappingSettings.MetadataSettings.FileContentApprovalStatus;
-                            comment = GetApprovalText(_contentApprovalStatus, item.ParentList().History());
+                            comment = GetApprovalText(_contentApprovalStatus, item.ParentList.History());
                             ReplaceContentApprovalCommentMacro(comment);
 
                             break;

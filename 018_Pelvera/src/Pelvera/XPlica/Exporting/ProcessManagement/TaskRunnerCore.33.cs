@@ -622,7 +622,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             try
             {
-                if (this._taskSettings.Metadata.ExportSharePointColumns != ExportSharePointColumns.Ignore_All_Metadata)
+                if (this._taskSettings.Metadata.ExportSharePointColumns != ExportSharePointColumnsOptions.DoNotExport)
                 {
                     CultureInfo ci = new CultureInfo(this._sourceList.ListTemplateLocale, false);
 

@@ -106,7 +106,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // Runs if column export is enabled or if there are any cached source columns, so a
                 // non-empty cache alone is enough to start the copy.
-                if (_taskSettings.Metadata.ExportSharePointColumns != MetadataMode.None || _listCache.SourceLibraryMetadataColumns.Count != 0)
+                if (_taskSettings.Metadata.ExportSharePointColumns != ExportSharePointColumnsOptions.DoNotExport || _listCache.SourceLibraryMetadataColumns.Count != 0)
                 {
                     var sourceCultureInfo = new System.Globalization.CultureInfo(this._sourceList.Locale, false);
                     foreach (var field in _listCache.SourceLibraryMetadataColumns.Keys)
@@ -400,7 +400,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             StringBuilder mandatoryFiedlsWithBlanks = new StringBuilder();
             try
             {
-                if (_taskSettings.Metadata.ExportSharePointColumns != MetadataMode.None)
+                if (_taskSettings.Metadata.ExportSharePointColumns != ExportSharePointColumnsOptions.DoNotExport)
                 {
                     var sourceCultureInfo = new System.Globalization.CultureInfo(this._sourceList.Locale, false);
                     // Date values are treated as local time while lookup values are set. The
@@ -540,7 +540,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             StringBuilder mandatoryFiedlsWithBlanks = new StringBuilder();
             try
             {
-                if (_taskSettings.Metadata.ExportSharePointColumns != MetadataMode.None)
+                if (_taskSettings.Metadata.ExportSharePointColumns != ExportSharePointColumnsOptions.DoNotExport)
                 {
                     var sourceCultureInfo = new System.Globalization.CultureInfo(this._sourceList.Locale, false);
                     // Invariant date and time patterns are in force while folder values are

@@ -46,9 +46,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     public partial class TaskRunnerCore : TaskRunnerBase, ITaskRunner
     {
         /// <summary>
-        /// Group identifiers keyed by string, kept for the life of this runner.
+        /// The groups created with another owner than the default one, with that owner (.27 adds them, .26 and .29 set
+        /// the owners once the users are migrated), kept for the life of this runner.
         /// </summary>
-        private Dictionary<string, string> _groupIds = new Dictionary<string, string>();
+        private Dictionary<Pelvera.SharePoint.Remoting.SPGroup, string> _groupIds = new Dictionary<Pelvera.SharePoint.Remoting.SPGroup, string>();
 
         #region Constructor
         public TaskRunnerCore(string serverUrl, string token, bool useDefaultCredentials, bool encrypt,

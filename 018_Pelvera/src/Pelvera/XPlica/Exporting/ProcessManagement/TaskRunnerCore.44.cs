@@ -18,6 +18,8 @@ using Pelvera.XPlica.Exporting.RuleGeneratorService14;
 using Pelvera.XPlica.Exporting.SOM;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
+using Folder = Pelvera.SharePoint.Remoting.SPFolder;
+using Web = Pelvera.SharePoint.Remoting.SPWeb;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
@@ -1389,7 +1391,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								{
 									SetQuickLaunchNavigation(_destinationWeb.RequestManager, _sourceWeb, _destinationWeb);
 								}
-								if (_sourceWeb != null && _destinationWeb != null && _sourceWeb.SPVersion > 0 && _destinationWeb.SPVersion > SPVersionFamily.SharePoint2007 && _taskSettings.WebPageOption.HomePageOption == WebPageSettings.HomePageOptions.Migrate)
+								if (_sourceWeb != null && _destinationWeb != null && _sourceWeb.SPVersion > 0 && _destinationWeb.SPVersion > SPVersionFamily.SharePoint2007 && _taskSettings.WebPageOption.HomePageOption == WebPageOptions.HomePageOptions.AssignFromSource)
 								{
 									SetHomePageAndGlobalNavigation(_sourceWeb, _destinationWeb);
 								}

@@ -322,7 +322,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 										// ExportWeb must run before the counts are read, since the
 										// counts come from the web loaded with the current filter
 										// and master page and theme options.
-										_sourceWeb.ExportWeb(new ProcessStatusUpdater(false), exportFilter, (_taskSettings.WebPageOption.MasterPageOption != IncludeType.Include ? false : true), (_taskSettings.WebPageOption.ThemeOption != IncludeType.Include ? false : true));
+										_sourceWeb.ExportWeb(new ProcessStatusUpdater(false), exportFilter, (_taskSettings.WebPageOption.MasterPageOption != WebPageOptions.MasterPageOptions.Migrate ? false : true), (_taskSettings.WebPageOption.ThemeOption != WebPageOptions.ThemeOptions.Migrate ? false : true));
 										webCount = _sourceWeb.GetWebsCount();
 										listCount = _sourceWeb.GetListsCount();
 										itemCount = _sourceWeb.GetListItemsCount();

@@ -147,7 +147,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     if (_taskSettings.ItemOptions.ReferenceColumnOption == ReferenceColumnOption.UseDefaultTemplate)
                     {
-                        AssociateReferenceColumnForListType(_sourceList.ListType());
+                        AssociateReferenceColumnForListType(_sourceList.ListType);
                     }
                 }
 
@@ -159,12 +159,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     // For list type 101 the append flag is set after the standard query is
                     // removed, so on later calls, with the flag now set, the removal is skipped.
-                    if (!_taskSettings.appendCustomCamlQuery && _sourceList.ListType() == 101)
+                    if (!_taskSettings.appendCustomCamlQuery && _sourceList.ListType == 101)
                     {
                         RemoveStandardQueryForFolderAndItemEnumerationProcess();
                         _taskSettings.appendCustomCamlQuery = true;
                     }
-                    else if (!_taskSettings.appendCustomCamlQuery && _sourceList.ListType() != 101)
+                    else if (!_taskSettings.appendCustomCamlQuery && _sourceList.ListType != 101)
                     {
                         RemoveStandardQueryForFolderAndItemEnumerationProcess();
                     }
@@ -285,7 +285,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // For list type 600 the method returns right after building the list-pair
                     // cache, so no site field error is reported and the web-pair cache is never
                     // built.
-                    if (_sourceList != null && _sourceList.ListType() == 600)
+                    if (_sourceList != null && _sourceList.ListType == 600)
                     {
                         return;
                     }

@@ -19,6 +19,7 @@ using System.Xml;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using Microsoft.SharePoint.Client;
 using File = System.IO.File;
+using Folder = Pelvera.SharePoint.Remoting.SPFolder;
 using Pelvera.XPlica.Exporting.Workflows;
 using Pelvera.XPlica.Exporting.ContentManagement.SyncFileManagement;
 using Pelvera.XPlica.Exporting.MappingResolverAssets;

@@ -18,6 +18,7 @@ using Pelvera.Windows.Application.Text;
 using System.Globalization;
 using System.Security.Authentication;
 using Pelvera.SharePoint.Remoting;
+using Field = Pelvera.SharePoint.Remoting.SPField;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

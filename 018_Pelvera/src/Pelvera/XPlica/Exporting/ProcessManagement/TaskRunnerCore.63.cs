@@ -189,7 +189,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     _targetItem = (objTargetItem as RemoteFolder).GetItem();
                                 }
 
-                                if (_targetItem != null && _targetItem.Exists())
+                                if (_targetItem != null && _targetItem.Exists)
                                 {
                                     // With "since last update", a destination item whose change
                                     // time is the same as or later than the source is skipped
@@ -320,7 +320,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     if (_taskSettings.ItemOptions.ItemAction == ItemActionOptions.CreateNew)
                     {
-                        if (targetFolder.GetItem() != null && targetFolder.GetItem().Exists())
+                        if (targetFolder.GetItem() != null && targetFolder.GetItem().Exists)
                         {
                             _targetItem = targetFolder.GetItem();
                         }
@@ -331,7 +331,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     {
                         // A folder counts as existing if either its list item or the folder itself
                         // exists. If neither exists, Update ends with the initial true.
-                        if ((targetFolder.GetItem() != null && targetFolder.GetItem().Exists()) || targetFolder.Exists())
+                        if ((targetFolder.GetItem() != null && targetFolder.GetItem().Exists) || targetFolder.Exists)
                         {
                             switch (_taskSettings.ItemOptions.Option)
                             {
@@ -355,7 +355,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     return true;
 
                                 case ExistingItemSettingsOptions.CreateNewVersion:
-                                    if (targetFolder.GetItem() != null && targetFolder.GetItem().Exists())
+                                    if (targetFolder.GetItem() != null && targetFolder.GetItem().Exists)
                                     {
                                         _targetItem = targetFolder.GetItem();
                                     }

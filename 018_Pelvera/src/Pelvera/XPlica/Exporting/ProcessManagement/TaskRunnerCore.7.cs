@@ -195,7 +195,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 if (webTemplate != string.Empty && _sourceWebTemplates != null)
                                 {
                                     var OriginalWebTemplate = from temp in _sourceWebTemplates.Cast<WebTemplate>()
-                                                              where string.Equals(temp.Template, webTemplate, StringComparison.InvariantCultureIgnoreCase)
+                                                              where string.Equals(temp.Name, webTemplate, StringComparison.InvariantCultureIgnoreCase)
                                                               select temp;
                                     if (OriginalWebTemplate.Any())
                                     {
@@ -221,7 +221,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                  select temp;
                             if (temptemplateid.Any())
                             {
-                                template = temptemplateid.First().Template;
+                                template = temptemplateid.First().Name;
                                 siteCreationStatus = true;
                             }
 

@@ -13,6 +13,7 @@ using Pelvera.Windows.Application.Logging;
 
 using Pelvera.XPlica.Exporting.Model;
 using FileShare;
+using Pelvera.SharePoint.Remoting;
 using Microsoft.SharePoint.Client.Taxonomy;
 using XPlicaUsersAndPermissionManagement = Pelvera.XPlica.Exporting.XPlicaListManagement;
 #endregion Namespaces
@@ -36,8 +37,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         #region Constructors
 
-        public WebDetailsCache(WebPermissions.WebDetails sourceWeb,
-                                WebPermissions.WebDetails destinationWeb,
+        public WebDetailsCache(SPWeb sourceWeb,
+                                SPWeb destinationWeb,
                                 TaskSettings taskSettings,
                                 SPMetadataRemoteUpdater x64Updater,
                                 TaskRunnerCore taskRunnerCore,
@@ -48,22 +49,22 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             _sourceWeb = sourceWeb;
             _destinationWeb = destinationWeb;
             _isSiteMigration = isSiteMigration;
-            _sourceWebUnavailableRoles = new List<WebPermissions.RoleDefinition>();
-            _destinationaWebUpdateRoles = new Dictionary<WebPermissions.RoleDefinition, WebPermissions.RoleDefinition>();
-            _destinationCreateRoles = new List<WebPermissions.RoleDefinition>();
-            _sourceWebUnavailableGroups = new List<WebPermissions.WebGroups.WebGroup>();
-            _destinationaWebUpdateGroups = new Dictionary<WebPermissions.WebGroups.WebGroup, WebPermissions.WebGroups.WebGroup>();
-            _destinationCreateGroups = new List<WebPermissions.WebGroups.WebGroup>();
-            _destinationUpdateUsers = new List<WebPermissions.Users.User>();
-            _destinationCreateUsers = new List<WebPermissions.Users.User>();
+            _sourceWebUnavailableRoles = new List<SPRoleDefinition>();
+            _destinationaWebUpdateRoles = new Dictionary<SPRoleDefinition, SPRoleDefinition>();
+            _destinationCreateRoles = new List<SPRoleDefinition>();
+            _sourceWebUnavailableGroups = new List<SPGroup>();
+            _destinationaWebUpdateGroups = new Dictionary<SPGroup, SPGroup>();
+            _destinationCreateGroups = new List<SPGroup>();
+            _destinationUpdateUsers = new List<SharePointUser>();
+            _destinationCreateUsers = new List<SharePointUser>();
             _x64Updater = x64Updater;
             // This starts as true, and the shown code only ever sets it to true, so
             // IsSourceSiteColumnReplicated reports true.
             _canProceedFileMigration = true;
 
-            _taxonomyHiddenNoteFields = new List<WebPermissions.Field>();
+            _taxonomyHiddenNoteFields = new List<SPField>();
 
-            _taxonomyHiddenNoteFields = new List<WebPermissions.Field>();
+            _taxonomyHiddenNoteFields = new List<SPField>();
 
             _unavailableFields = new List<string>();
 
@@ -73,12 +74,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             _siteFieldcreationError = string.Empty;
 
-            UsersandPermissions.PermissionSettingsOption permissionOption = _taskSettings.PermissionSettings.option;
+            SPPermissionSettings.PermissionOption permissionOption = _taskSettings.PermissionSettings.option;
 
             // Prepare cache - if export or import - and migration modified
-            if (_sourceWeb.WebType >= WebPermissions.WebType.Export)
+            if (_sourceWeb.WebType >= WebType.Export)
             {
-                if ((_x64Updater != null && _x64Updater.CanUpdateSystemMetadata) || (_destinationWeb.WebType > WebPermissions.WebType.Export))
+                if ((_x64Updater != null && _x64Updater.CanUpdateSystemMetadata) || (_destinationWeb.WebType > WebType.Export))
                 {
                     if (_taskSettings.Metadata.ExportSharePointColumns != ExportSharePointColumnsOptions.DoNotExport)
                     {
@@ -103,12 +104,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             // and the unavailable lists are kept.
             try
             {
-                _destinationCreateGroups = new List<WebPermissions.WebGroups.WebGroup>();
-                _destinationCreateUsers = new List<WebPermissions.Users.User>();
-                _destinationCreateRoles = new List<WebPermissions.RoleDefinition>();
-                _destinationaWebUpdateGroups = new Dictionary<WebPermissions.WebGroups.WebGroup, WebPermissions.WebGroups.WebGroup>();
-                _destinationaWebUpdateRoles = new Dictionary<WebPermissions.RoleDefinition, WebPermissions.RoleDefinition>();
-                _destinationUpdateUsers = new List<WebPermissions.Users.User>();
+                _destinationCreateGroups = new List<SPGroup>();
+                _destinationCreateUsers = new List<SharePointUser>();
+                _destinationCreateRoles = new List<SPRoleDefinition>();
+                _destinationaWebUpdateGroups = new Dictionary<SPGroup, SPGroup>();
+                _destinationaWebUpdateRoles = new Dictionary<SPRoleDefinition, SPRoleDefinition>();
+                _destinationUpdateUsers = new List<SharePointUser>();
             }
             catch (Exception ex)
             {
@@ -127,23 +128,23 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// </summary>
         private void AssociateSourceWebFields()
         {
-            List<WebPermissions.TermSetDetails> terms = null;
+            List<TaxonomyDetails> terms = null;
             if ((_x64Updater != null && _x64Updater.CanUpdateSystemMetadata))
             {
-                if (_destinationWeb.WebType  > WebPermissions.WebType.Import)
+                if (_destinationWeb.WebType  > WebType.Import)
                 {
                     terms = _taskRunnerCore.GetTermSetInformation(_destinationWeb);
                 }
-                _fieldsToCreate = new WebPermissions.FieldCreation(_sourceWeb, _destinationWeb,  null, terms);
+                _fieldsToCreate = new SPFieldCreator(_sourceWeb, _destinationWeb,  null, terms);
 
             }
-            else if (_destinationWeb.WebType > WebPermissions.WebType.Export)
+            else if (_destinationWeb.WebType > WebType.Export)
             {
-                if (_destinationWeb.WebType  > WebPermissions.WebType.Import)
+                if (_destinationWeb.WebType  > WebType.Import)
                 {
                     terms = _taskRunnerCore.GetTermSetInformation(_destinationWeb);
                 }
-                _fieldsToCreate = new WebPermissions.FieldCreation(_sourceWeb, _destinationWeb, null, terms);
+                _fieldsToCreate = new SPFieldCreator(_sourceWeb, _destinationWeb, null, terms);
 
             }
             XElement fields = null;
@@ -152,13 +153,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 _taskRunnerCore.ActionTime = DateTime.Now;
                 _taskRunnerCore.ActionName = LanguageFile.Stage_CrossCheckingColumns;
                 _taskRunnerCore.UpdateRunnerUI(LanguageFile.Stage_CrossCheckingColumns, _taskRunnerCore._index, TaskRunnerCore.UIUpdateState.Migration);
-                IEnumerable<WebPermissions.Field> UnresolvedSiteColumns = null;
+                IEnumerable<SPField> UnresolvedSiteColumns = null;
                 bool fieldAdditioncheck = false;
                 // Pass one keeps source columns whose display name, compared case-insensitively,
                 // matches no visible destination column; hidden destination columns never block a
                 // source column here.
-                var columnswithpattern = from sfield in _taskRunnerCore.UnresolvedSiteColumns.Cast<WebPermissions.Field>()
-                                         let destinationfieldcoll = from dfield in _destinationWeb.Fields.Cast<WebPermissions.Field>()
+                var columnswithpattern = from sfield in _taskRunnerCore.UnresolvedSiteColumns.Cast<SPField>()
+                                         let destinationfieldcoll = from dfield in _destinationWeb.Fields.Cast<SPField>()
                                                                     where ((!dfield.Hidden))
                                                                     select dfield.DisplayName.ToUpperInvariant()
                                          where !destinationfieldcoll.Contains(sfield.DisplayName.ToUpperInvariant())
@@ -168,11 +169,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // Pass two narrows the name survivors to those whose Id is also absent on the
                     // destination, this time checking hidden columns as well. A column is dropped
                     // when either its visible name or its Id already exists.
-                    UnresolvedSiteColumns = from sfield in columnswithpattern.Cast<WebPermissions.Field>()
-                                            let destinationfieldcoll = from dfield in _destinationWeb.Fields.Cast<WebPermissions.Field>()
+                    UnresolvedSiteColumns = from sfield in columnswithpattern.Cast<SPField>()
+                                            let destinationfieldcoll = from dfield in _destinationWeb.Fields.Cast<SPField>()
 
-                                                                       select dfield.Id
-                                            where !destinationfieldcoll.Contains(sfield.Id)
+                                                                       select dfield.ID
+                                            where !destinationfieldcoll.Contains(sfield.ID)
                                             select sfield;
                 }
                 else
@@ -188,7 +189,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     if (_fieldsToCreate != null)
                     {
-                        foreach (WebPermissions.Field sField in UnresolvedSiteColumns)
+                        foreach (SPField sField in UnresolvedSiteColumns)
                         {
                             #region "Column (Source Site Column) Exportion exceptions based on Settings at the start of Task Migration"
 
@@ -305,12 +306,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                     if (fields.Elements().Count() > 0)
                     {
-                        if (_destinationWeb.WebType > WebPermissions.WebType.Export)
+                        if (_destinationWeb.WebType > WebType.Export)
                         {
                             // A destination of a type above Export takes the client-side path. Any
                             // other destination reaches here only through the x64 updater branch
                             // of AssociateSourceWebFields.
-                            string[] result = _destinationWeb.Fields.CreateFields(_fieldsToCreate.GenerateSOMSchema(fields).ToList(), _destinationWeb, Guid.Empty);
+                            string[] result = _destinationWeb.Fields.AddFieldAsXml(_fieldsToCreate.GenerateSOMSchema(fields).ToList(), _destinationWeb);
 
                             // A non-empty result holds per-column error messages. They are joined
                             // with no separator into a single log entry.
@@ -328,7 +329,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         {
                             // For this path the site schema is converted to the updater's column
                             // type before it is sent.
-                            XPlicaListManagement.ColumnDetails[] externalFields = ConvertXPlicaColumnDetails(_fieldsToCreate.GenerateSOMSchemaSite(fields));
+                            XPlicaListManagement12.ColumnDetails[] externalFields = ConvertXPlicaColumnDetails(_fieldsToCreate.GenerateSOMSchemaSite(fields));
 
                             if (externalFields.Count() > 0)
                             {
@@ -373,7 +374,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// GetColumnCreationOptions
         /// </summary>
         /// <param name="sourceField"></param>
-        private void GetColumnCreationOptions(WebPermissions.Field sourceField)
+        private void GetColumnCreationOptions(SPField sourceField)
         {
             try
             {
@@ -391,7 +392,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     _fieldsToCreate.TargetList = string.Empty;
 
                     //only when the source column is lookup, managed meta data or external data column the option is considered.
-                    switch (sourceField.FieldType)
+                    switch (sourceField.Type)
                     {
                         case LanguageFile.LookupColumn:
                         case LanguageFile.LookupMulticolumn:
@@ -459,18 +460,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Copies each external content type entry field by field into the local model. A null
         /// input gives an empty list.
         /// </summary>
-        private List<WebPermissions.ExternalContentTypeDetails> ConvertExternalContentTypeDetails(XPlicaListManagement14.ExternalContentTypeDetails[] externalContentTypeDetails)
+        private List<ExternalDetails> ConvertExternalContentTypeDetails(XPlicaListManagement14.ExternalContentTypeDetails[] externalContentTypeDetails)
         {
-            List<WebPermissions.ExternalContentTypeDetails> finalExternalCt = new List<WebPermissions.ExternalContentTypeDetails>();
+            List<ExternalDetails> finalExternalCt = new List<ExternalDetails>();
 
             if (externalContentTypeDetails != null)
             {
                 foreach (XPlicaListManagement14.ExternalContentTypeDetails sourceExternalCT in externalContentTypeDetails)
                 {
-                    WebPermissions.ExternalContentTypeDetails destexternalCt = new WebPermissions.ExternalContentTypeDetails();
+                    ExternalDetails destexternalCt = new ExternalDetails();
                     destexternalCt.EntityName = sourceExternalCT.EntityName;
-                    destexternalCt.EntityNameSpace = sourceExternalCT.EntityNameSpace;
-                    destexternalCt.SystemInstance = sourceExternalCT.SystemInstance;
+                    destexternalCt.EntityNamespace = sourceExternalCT.EntityNameSpace;
+                    destexternalCt.SystemInsance = sourceExternalCT.SystemInstance;
                     destexternalCt.SecondaryFields = sourceExternalCT.SecondaryFields;
                     finalExternalCt.Add(destexternalCt);
                 }
@@ -478,17 +479,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             return finalExternalCt;
         }
-        private XPlicaListManagement.ColumnDetails[] ConvertXPlicaColumnDetails(WebPermissions.ColumnDetails[] inputList)
+        private XPlicaListManagement12.ColumnDetails[] ConvertXPlicaColumnDetails(ColumnDetails[] inputList)
         {
             // The result array is sized from inputList before any null check, so a null input
             // throws here instead of reaching the guard below.
-            XPlicaListManagement.ColumnDetails[] values = new XPlicaListManagement.ColumnDetails[inputList.Length];
+            XPlicaListManagement12.ColumnDetails[] values = new XPlicaListManagement12.ColumnDetails[inputList.Length];
             int count = 0;
             if (inputList != null)
             {
-                foreach (WebPermissions.ColumnDetails item in inputList)
+                foreach (ColumnDetails item in inputList)
                 {
-                    XPlicaListManagement.ColumnDetails columnDetails = new XPlicaListManagement.ColumnDetails();
+                    XPlicaListManagement12.ColumnDetails columnDetails = new XPlicaListManagement12.ColumnDetails();
                     columnDetails.FieldSchema = item.Schema;
                     columnDetails.DefaultView = item.DefaultView;
                     columnDetails.ContentType = item.ContentType;
@@ -507,39 +508,39 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             // Collects note-type fields from both webs, then keeps those that some field in either
             // web names as its TaxonomyHiddenFieldID. For example, a source MMD column whose
             // hidden field Id equals note field N puts N on the skip list.
-            List<WebPermissions.Field> webfieldsList = new List<WebPermissions.Field>();
+            List<SPField> webfieldsList = new List<SPField>();
 
             try
             {
-                foreach (WebPermissions.Field field in _sourceWeb.Fields)
+                foreach (SPField field in _sourceWeb.Fields)
                 {
-                    if (field.FieldType == LanguageFile.FIELD_HIDDEN_NOTES_TYPE)
+                    if (field.Type == LanguageFile.FIELD_HIDDEN_NOTES_TYPE)
                     {
                         webfieldsList.Add(field);
                     }
                 }
 
-                foreach (WebPermissions.Field field in _destinationWeb.Fields)
+                foreach (SPField field in _destinationWeb.Fields)
                 {
-                    if (field.FieldType == LanguageFile.FIELD_HIDDEN_NOTES_TYPE)
+                    if (field.Type == LanguageFile.FIELD_HIDDEN_NOTES_TYPE)
                     {
                         webfieldsList.Add(field);
                     }
                 }
 
-                foreach (WebPermissions.Field webField in webfieldsList)
+                foreach (SPField webField in webfieldsList)
                 {
-                    foreach (WebPermissions.Field field in _sourceWeb.Fields)
+                    foreach (SPField field in _sourceWeb.Fields)
                     {
-                        if (webField.Id == field.TaxonomyHiddenFieldID)
+                        if (webField.ID == field.TaxonomyHiddenFieldID)
                         {
                             _taxonomyHiddenNoteFields.Add(webField);
                         }
                     }
 
-                    foreach (WebPermissions.Field field in _destinationWeb.Fields)
+                    foreach (SPField field in _destinationWeb.Fields)
                     {
-                        if (webField.Id == field.TaxonomyHiddenFieldID)
+                        if (webField.ID == field.TaxonomyHiddenFieldID)
                         {
                             _taxonomyHiddenNoteFields.Add(webField);
                         }
@@ -548,27 +549,27 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 // The taxonomy display value and keyword fields from both webs are also excluded,
                 // whenever they exist.
-                WebPermissions.Field sourceTaxFieldDisplayValue = _sourceWeb.Fields.GetField(LanguageFile.Taxonomy_DisplayValue);
+                SPField sourceTaxFieldDisplayValue = _sourceWeb.Fields[LanguageFile.Taxonomy_DisplayValue];
                 if (sourceTaxFieldDisplayValue != null)
                 {
                     _taxonomyHiddenNoteFields.Add(sourceTaxFieldDisplayValue);
                 }
 
-                WebPermissions.Field sourceTaxField = _sourceWeb.Fields.GetField(LanguageFile.Taxonomy_Keyword);
+                SPField sourceTaxField = _sourceWeb.Fields[LanguageFile.Taxonomy_Keyword];
                 if (sourceTaxField != null)
                 {
                     _taxonomyHiddenNoteFields.Add(sourceTaxField);
                 }
 
 
-                WebPermissions.Field destTaxFieldDisplayValue = _destinationWeb.Fields.GetField(LanguageFile.Taxonomy_DisplayValue);
+                SPField destTaxFieldDisplayValue = _destinationWeb.Fields[LanguageFile.Taxonomy_DisplayValue];
                 if (destTaxFieldDisplayValue != null)
                 {
                     _taxonomyHiddenNoteFields.Add(destTaxFieldDisplayValue);
 
                 }
 
-                WebPermissions.Field destTaxField = _destinationWeb.Fields.GetField(LanguageFile.Taxonomy_Keyword);
+                SPField destTaxField = _destinationWeb.Fields[LanguageFile.Taxonomy_Keyword];
                 if (destTaxField != null)
                 {
                     _taxonomyHiddenNoteFields.Add(destTaxField);

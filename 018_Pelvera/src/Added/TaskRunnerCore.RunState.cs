@@ -1,0 +1,124 @@
+// Members of TaskRunnerCore that the main version's partial files read and write and that no file of the first commit
+// declares (missing from it), typed from their uses. The collections that partials of several versions fill with their own
+// item types (site columns, web templates, web parts, navigation nodes, taxonomy fields) are the non-generic collection
+// interfaces, which every one of those List<T>/Dictionary<K,V> assignments and Cast<T>/foreach reads fit. Also: the
+// inventory totals (TaskRunnerCore.cs's InventoryRequestHandler), the log labels .12 writes under, the workflow definition
+// property keys .49 sets, the connection users .55 records in the run's result set, and the request parity the run's
+// connections are opened with.
+using System.Collections;
+using System.Collections.Generic;
+using System.Net;
+using Pelvera.SharePoint.Remoting;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    public partial class TaskRunnerCore
+    {
+        // The content type the current file, folder or item is created with on the destination list (.23, .24, .33, .38):
+        // the destination list's default one or the one named by the rules.
+        private SPContentType _destinationContentType;
+
+        // The reference columns of the current list pair (.9 resolves them, .63 reads the source value through them).
+        private SPField _sourceReferenceField;
+        private SPField _destinationReferenceField;
+        private string _destinationReferenceColumnName;
+
+        // The lists whose lookup columns wait for their target list, with the first lookup field found (.63 AddLookupList;
+        // .17 goes through them once the web's lists are migrated).
+        private Dictionary<IXPlicaList, SPField> _listWithLookupColumns;
+
+        // Site columns that could not be created on the destination yet (.18, .44, .45, .56).
+        private IList _unresolvedSiteColumns;
+        // Taxonomy fields whose term store could not be resolved (.20, .22, .39).
+        private IList _unresolvedTaxonomyFields;
+        // The web templates of the source and destination site (.2, .7, .23, .44).
+        private IList _sourceWebTemplates;
+        private IList _targetWebTemplates;
+        // Web parts to set up again once the whole web is migrated (.17, .44), and the list-level web part pages (.10, .18).
+        private IList _webPartsToRetry;
+        private IList _webPartsForListLevel;
+        // The source navigation of each destination web, by its URL, applied at the end of the run (.2, .44, .52).
+        private IDictionary _topLinkNodes;
+        private IDictionary _quickLaunchNodes;
+
+        // The size of the file being copied (.10), handed to the check-in (.21).
+        private long _fileSizeInBytes;
+        // The versions of the file being copied, recorded for its action row (.10).
+        private List<ActionVersionDetails> _actionVersionDetails = new List<ActionVersionDetails>();
+        // The folder of the news feed list being exported (.16), handed on to its items' export (.4).
+        private SPFolder _newsFeedFolder;
+
+        // The inventory totals (TaskRunnerCore.cs's InventoryRequestHandler counts every list, item and web it collects).
+        private int _totalItemsCount;
+        private int _totalListsCount;
+        private int _totalWebsCount;
+
+        /// <summary>The module .12 writes its workflow and wiki page log lines under: the task's name.</summary>
+        private string Label
+        {
+            get { return _taskName ?? string.Empty; }
+        }
+
+        /// <summary>The module .12 writes its file merge log lines under: the task's type.</summary>
+        private string ProcessTypeCaption
+        {
+            get { return _taskType ?? string.Empty; }
+        }
+
+        /// <summary>The label .49 logs a workflow definition that could not be saved with.</summary>
+        private string WorkflowDefinitionLabel
+        {
+            get { return nameof(WorkflowDefinitionLabel); }
+        }
+
+        // The keys of the workflow definition properties .49 sets (placeholders holding their own name, as in Constants.cs).
+        private string PropertyRestrictToScope { get { return nameof(PropertyRestrictToScope); } }
+        private string PropertyStartOnCreate { get { return nameof(PropertyStartOnCreate); } }
+        private string PropertyStartOnChange { get { return nameof(PropertyStartOnChange); } }
+        private string PropertyStartManually { get { return nameof(PropertyStartManually); } }
+        private string PropertyListStartOnCreate { get { return nameof(PropertyListStartOnCreate); } }
+        private string PropertyListStartOnChange { get { return nameof(PropertyListStartOnChange); } }
+        private string PropertyListStartManually { get { return nameof(PropertyListStartManually); } }
+
+        /// <summary>
+        /// Records the accounts the run connects to the source and destination sites with in the task's row of the result
+        /// set (its SourceDomainUserName and DestinationDomainUserName columns), as .55 calls it before the export starts.
+        /// </summary>
+        private void TrackConnectionUserDetails()
+        {
+            UpdateTaskProcessDetails();
+            if (taskProcessDetailsRow == null)
+            {
+                return;
+            }
+            taskProcessDetailsRow.SourceDomainUserName = DomainUserName(_sourceCredentials);
+            taskProcessDetailsRow.DestinationDomainUserName = DomainUserName(_destinationCredentials);
+            taskProcessDetails.AcceptChanges();
+        }
+
+        // The request parity the run's connections (032's HttpRequestManager, .44/.45) and script updaters (.23) are opened
+        // with, as the list pages make it (022 SharePointLibraryLists.RequestParityProvider, which 018 cannot reference; its key
+        // values are the first commit's placeholders, and HttpRequestManager checks the parity as it stands).
+        private const string REQUEST_PARITY = "cn=Remoting,cn=ObjectModel,ou=ROM,O=Pelvera Software Systems,rt=RPC,rt=SOAP,rp=ManageRequest";
+        private const string PARITY_PASSPHRASE = "<passphrase>";
+        private const string PARITY_SALTVALUE = "<salt>";
+        private const int PARITY_ITERATIONS = 367;
+        private const string PARITY_INITVECTOR = "<init-vector>";
+        private const short PARITY_KEYSIZE = 256;
+
+        private static string GetRequestParity()
+        {
+            return Pelvera.Windows.Application.Text.Cryptographer.AesEncrypt(PARITY_PASSPHRASE, PARITY_SALTVALUE, PARITY_INITVECTOR, PARITY_ITERATIONS, REQUEST_PARITY, PARITY_KEYSIZE);
+        }
+
+        private static string DomainUserName(ICredentials credentials)
+        {
+            NetworkCredential credential = credentials as NetworkCredential;
+            if (credential == null || string.IsNullOrEmpty(credential.UserName))
+            {
+                return string.Empty;
+            }
+            return string.IsNullOrEmpty(credential.Domain) ? credential.UserName : credential.Domain + "\\" + credential.UserName;
+        }
+    }
+}
