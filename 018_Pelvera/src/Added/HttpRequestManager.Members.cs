@@ -95,6 +95,7 @@ namespace Pelvera.XPlica.Exporting
         public static Csom.ClientContext CreateSharePointClientContext(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
         public static Csom.ClientContext GetCSOMClientContext(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
         public static Csom.ClientContext GetDestinationClientContext(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
+        public static Csom.ClientContext GetClientObject(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
         public static Csom.ClientContext GetSPClientObject(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
 
         /// <summary>The web at the URL, read through this connection (the caller then takes a list from it).</summary>
@@ -109,6 +110,15 @@ namespace Pelvera.XPlica.Exporting
             if (web == null)
                 errorMessage = "The web " + url + " could not be reached.";
             return web;
+        }
+
+        /// <summary>The number of items the list holds, as the web reads it now.</summary>
+        public static int GetListItemsCount(this HttpRequestManager requestManager, IXPlicaList list, SPWeb web)
+        {
+            if (list == null || list.List == null)
+                return 0;
+            SPList current = web != null ? web.Lists[list.List.ID] : null;
+            return (current ?? list.List).ItemCount;
         }
 
         public static ICredentials GetCredentials(this HttpRequestManager requestManager) => requestManager.Credentials;

@@ -10,7 +10,7 @@ using System.Runtime.CompilerServices;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
-namespace Pelvera.XPlica.Exporting.ProcessManagement
+namespace Pelvera.XPlica.Exporting
 {
     internal static class IXPlicaListMembers
     {
@@ -94,6 +94,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>The list's template number (TaskRunnerCore.Names' SPListType).</summary>
             public int ListType => list.List.ServerTemplate;
 
+            /// <summary>The list's template number under the name .4 tests the newsfeed (MicroFeed, 544) list by.</summary>
+            public int FeatureIds => list.List.ServerTemplate;
+
             /// <summary>The list's root folder.</summary>
             public SPFolder RootFolder => list.List.Root;
 
@@ -123,7 +126,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public string SPWebRegionalCalenderName => new CultureInfo(list.List.Locale).Name;
 
             /// <summary>The URL of the site collection the list is in.</summary>
-            public string SiteCollectionName => list.List.ParentWeb.TopRoot.Url;
+            public string SiteCollectionName => list.List.ParentWeb.TopRoot?.Url;
 
             /// <summary>The web's version family (compared with the SharePoint versions by number).</summary>
             public SPVersionFamily SharepointSiteVersion => list.List.ParentWeb.Version.Family;
@@ -187,6 +190,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static SPWeb GetStore(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb Context(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb GetList_ContainedWeb(this IXPlicaList list) => list.List.ParentWeb;
+        // The list's web as .54 hands it to the web cache (WebDetailsCache) and reads the admin URL from it.
+        public static SPWeb ClientList(this IXPlicaList list) => list.List.ParentWeb;
         // The repository .38 resolves users through (the destination web when there is no list).
         public static SPWeb GetRepository(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb GetSiteInfo(this IXPlicaList list) => list.List.ParentWeb.TopRoot;
@@ -196,7 +201,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static bool IsInRootWeb(this IXPlicaList list)
         {
             SPWeb web = list.List.ParentWeb;
-            return string.Equals(web.Url.TrimEnd('/'), web.TopRoot.Url.TrimEnd('/'), StringComparison.OrdinalIgnoreCase);
+            SPWeb root = web.TopRoot;
+            return root != null && string.Equals(web.Url.TrimEnd('/'), root.Url.TrimEnd('/'), StringComparison.OrdinalIgnoreCase);
         }
 
         // The list's folders.
@@ -247,6 +253,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static SPWeb getSourceToDestinationUserIDandEmail(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb KsvQaZ(this IXPlicaList list) => list.List.ParentWeb;
 
+        /// <summary>The kind of source the list is: 1, a SharePoint list (the run's lists always are; .40 checks attachment names then).</summary>
+        public static int GetSiteType(this IXPlicaList list) => 1;
         /// <summary>True for a site pages library (template 119), whose modern pages go through the page import.</summary>
         public static bool IsModernPagesLibrary(this IXPlicaList list) => list.List.ServerTemplate == 119;
         /// <summary>The list's time zone offset in minutes, as the CAML settings subtract it from date values.</summary>

@@ -1,19 +1,21 @@
-// 032's field (SPField), field collection and content type under the names the main version's TaskRunnerCore
-// partials read them by (.17-.19 and .32/.33 set and compile metadata values, .38 checks required fields, .45 walks
-// content type hierarchies, .56 copies list field settings, .26/.57 look fields up). Missing from the first commit;
-// each member hands on to what 032's classes already hold.
+// 032's field (SPField), field collection and content type, and RemoteObjectModel's field of a list, under the names
+// the main version's TaskRunnerCore partials and CAMLSettings read them by (.17-.19 and .32/.33 set and compile metadata
+// values, .23/.35-.37/.59 read columns by their internal names, .38 checks required fields, .45 walks content type
+// hierarchies, .56 copies list field settings, .26/.57 look fields up). Missing from the first commit; each member hands
+// on to what those classes already hold (the content type's web ids are in 032's SPContentType.Runner.vb).
 using System;
 using System.Collections.Generic;
 using System.Xml;
 using Pelvera.SharePoint.Remoting;
 
-namespace Pelvera.XPlica.Exporting.ProcessManagement
+namespace Pelvera.XPlica.Exporting
 {
     internal static class SPFieldMembers
     {
         extension(SPField spField)
         {
             public string TypeAsString => spField.Type;
+            public string SPType => spField.Type;
             public Guid Id => spField.ID;
             public bool IsHidden => spField.Hidden;
             public bool IsReadOnly => spField.ReadOnlyField;
@@ -22,6 +24,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public string ReferenceName => spField.InternalName;
             /// <summary>The field's internal name, as the RPC property tables are keyed (.37).</summary>
             public string FieldName => spField.InternalName;
+            /// <summary>The id of a taxonomy field's hidden note field (empty when it has none).</summary>
+            public Guid TaxonomyHiddenFieldID => Guid.TryParse(spField.TaxonomyHiddenNoteFieldID, out Guid id) ? id : Guid.Empty;
 
             /// <summary>The field's validation formula (its schema's Validation element); empty when it has none.</summary>
             public string ValidationCondition
@@ -77,6 +81,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         // The business data (BDC) column's parts.
         public static string GetBdcFieldName(this SPField field) => field.BdcField;
+        /// <summary>The business data column's identity field (its RelatedField), which holds the entity's id.</summary>
+        public static string GetPrimaryFieldInternalName(this SPField field) => field.RelatedField;
         public static string GetSystemInstanceName(this SPField field) => field.LobSystemInstance;
         public static string GetEntityName(this SPField field) => field.LobEntityName;
         public static Dictionary<string, string> GetSecondaryFieldNames(this SPField field) => field.BdcSecondaryFields ?? new Dictionary<string, string>();

@@ -1,12 +1,13 @@
-// 032's list (SPList) under the names the main version's TaskRunnerCore partials read it by where they hold it
-// directly (.8's list creation details, .15's folder lists, .30's item lists, .56's list settings, .2/.3's web
-// part lists). Missing from the first commit; each member hands on to a property or method the list already has.
+// 032's list (SPList) and list query (SPQuery) under the names the main version's TaskRunnerCore partials read them by
+// where they hold them directly (.8's list creation details, .15's folder lists, .30's item lists, .56's list settings,
+// .2/.3's web part lists, TaskRunnerCore.cs's item query). Missing from the first commit; each member hands on to a
+// property or method the list or query already has.
 using System;
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
-namespace Pelvera.XPlica.Exporting.ProcessManagement
+namespace Pelvera.XPlica.Exporting
 {
     internal static class SPListMembers
     {
@@ -45,6 +46,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>True when the list holds more items than one operation may touch (the list view threshold).</summary>
             public bool IsThrottledList => list.MaxItemsPerThrottledOperation > 0 && list.ItemCount > list.MaxItemsPerThrottledOperation;
         }
+
+        // The list query (032's SPQuery) as TaskRunnerCore.cs's request handler fills it: the fields to read (view
+        // fields) and the CAML where part (the query).
+        public static void SetGetFields(this SPQuery query, string viewFields) => query.ViewFields = viewFields;
+        public static void SetWherePart(this SPQuery query, string where) => query.Query = where;
 
         public static bool CanCreateFolder(this SPList list) => list.EnableFolderCreation;
         public static bool CanForceCheckOut(this SPList list) => list.RequireCheckOut;

@@ -47,15 +47,18 @@ namespace Pelvera.XPlica.Exporting
             }
         }
 
-        private static string StyleLibraryId(SPWeb web)
+        /// <summary>The web's list whose URL ends in that path (null when it has none).</summary>
+        private static SPList ListAt(SPWeb web, string urlEnd)
         {
             foreach (SPList list in web.Lists)
             {
-                if (list.AbsoluteUrl != null && list.AbsoluteUrl.TrimEnd('/').EndsWith("/Style Library", StringComparison.InvariantCultureIgnoreCase))
-                    return list.ID.ToString();
+                if (list.AbsoluteUrl != null && list.AbsoluteUrl.TrimEnd('/').EndsWith(urlEnd, StringComparison.InvariantCultureIgnoreCase))
+                    return list;
             }
-            return string.Empty;
+            return null;
         }
+
+        private static string StyleLibraryId(SPWeb web) => ListAt(web, "/Style Library")?.ID.ToString() ?? string.Empty;
 
         /// <summary>The user name the connection signs in with (empty when it holds no named credential).</summary>
         internal static string ConnectionUserName(HttpRequestManager requestManager)
@@ -118,6 +121,8 @@ namespace Pelvera.XPlica.Exporting
             /// <summary>Empty (not known): no field of the composed look holds a theme style sheet's URL.</summary>
             public string ThemeCssUrl => string.Empty;
 
+            /// <summary>The title of the web's list template gallery (empty when it has none).</summary>
+            public string ListTemplateName_SPName => ListAt(web, "/_catalogs/lt")?.Title ?? string.Empty;
             public bool UseTopNav => web.UseSharedNavigation;
             public List<NavigationNodes> TopLinkNodes => web.TopNavigationNodes;
 
@@ -159,6 +164,8 @@ namespace Pelvera.XPlica.Exporting
         public static int GetLanguage(this SPWeb web) => web.Language;
         public static string GetHomePageUrl(this SPWeb web) => web.WelcomePage;
         public static string GetWebSiteUrl(this SPWeb web) => web.Url;
+        /// <summary>The URL of the web's root folder (its server-relative URL).</summary>
+        public static string RootFolderUrl(this SPWeb web) => web.ServerRelativeUrl;
         public static string GetWebID(this SPWeb web) => web.ID.ToString();
         public static string GetSiteCollectionUrl(this SPWeb web) => web.TopSiteUrl;
         public static int GetVersionNumber(this SPWeb web) => web.Version.Major;
@@ -410,6 +417,68 @@ namespace Pelvera.XPlica.Exporting
             }
         }
 
+        /// <summary>
+        /// The id of the web's content type that the content type of that id derives from (the longest id it starts with,
+        /// content type ids growing from their parent's); empty when the web has none.
+        /// </summary>
+        public static string GetParentContentTypeName(this SPWeb web, string contentTypeId)
+        {
+            string parentId = string.Empty;
+            foreach (SPContentType contentType in web.ContentTypes)
+            {
+                if (!string.IsNullOrEmpty(contentType.ID) && contentTypeId != null && contentTypeId.Length > contentType.ID.Length
+                    && contentTypeId.StartsWith(contentType.ID, StringComparison.InvariantCultureIgnoreCase) && contentType.ID.Length > parentId.Length)
+                    parentId = contentType.ID;
+            }
+            return parentId;
+        }
+
+        /// <summary>
+        /// Creates the list after the source list (032's CreateList) and returns it, its URL through listUrl; null, with the
+        /// reason in creationLog, when it can't be created.
+        /// </summary>
+        public static SPList CreateList(this SPWeb web, SPList sourceList, int templateId, string documentTemplate, string templateFeatureId, ref string creationLog, ref string listUrl)
+        {
+            listUrl = web.CreateList(sourceList, templateId, documentTemplate, templateFeatureId);
+            if (string.IsNullOrEmpty(listUrl))
+            {
+                creationLog = "The list " + sourceList.Title + " could not be created.";
+                return null;
+            }
+            web.ResetListCollection();
+            return web.GetList(listUrl) ?? web.Lists[sourceList.Title];
+        }
+
+        /// <summary>Checks the page in when it is checked out; its URL, or empty when that fails.</summary>
+        public static string FileCheckIn(this SPWeb web, string pageUrl)
+        {
+            try
+            {
+                Csom.ClientContext context = web.RequestManager.CreateClientContext(web.Url);
+                Csom.File file = context.Web.GetFileByUrl(pageUrl);
+                context.Load(file);
+                context.ExecuteQuery();
+                if (file.CheckOutType != Csom.CheckOutType.None)
+                {
+                    file.CheckIn(string.Empty, Csom.CheckinType.MajorCheckIn);
+                    context.ExecuteQuery();
+                }
+                return pageUrl;
+            }
+            catch (Exception ex)
+            {
+                Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "FileCheckIn", pageUrl, ex.Message);
+                return string.Empty;
+            }
+        }
+
+        /// <summary>Writes the stream as the file of that name at the web's root (replacing one there).</summary>
+        public static void CopyFilesByUsingStream(this SPWeb web, SPWeb sourceWeb, string fileName, System.IO.Stream stream)
+        {
+            Csom.ClientContext context = web.RequestManager.CreateClientContext(web.Url);
+            Csom.File.SaveBinaryDirect(context, web.ServerRelativeUrl.TrimEnd('/') + "/" + fileName.TrimStart('/'), stream, true);
+        }
+
         /// <summary>Whether the web holds the file (its name relative to the web's URL).</summary>
         public static bool ExistFile(this SPWeb web, string fileName)
         {
@@ -466,5 +535,20 @@ namespace Pelvera.XPlica.Exporting
 
         /// <summary>The server's major version (12, 14, 15, 16).</summary>
         public static int GetMajorVersion(this SPVersion version) => version.Major;
+    }
+
+    /// <summary>How far the runner can reach a web (WebDetailsCache, whose level enum is internal to this part).</summary>
+    internal static class SPWebAccessLevel
+    {
+        extension(SPWeb web)
+        {
+            /// <summary>
+            /// A web the run reached is written through the client object model from 2010 on, through the web services
+            /// before; a web that is not there (no id) is not reached.
+            /// </summary>
+            public ProcessManagement.WebType WebType
+                => web == null || !web.Exists ? ProcessManagement.WebType.None
+                : (web.RequestManager != null && web.RequestManager.VersionFamily >= SPVersionFamily.SharePoint2010 ? ProcessManagement.WebType.ClientObjectModel : ProcessManagement.WebType.Import);
+        }
     }
 }

@@ -373,7 +373,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     {
         public const string BatchUpdateDefinition = nameof(BatchUpdateDefinition);
         public const string StrLeaf = nameof(StrLeaf);
-        public const string UserTypes = nameof(UserTypes);
+        // The field types .32 treats as user columns (a list it looks a field's type up in).
+        public static readonly string[] UserTypes = { nameof(UserTypes) };
     }
 
     internal static partial class DataConstant

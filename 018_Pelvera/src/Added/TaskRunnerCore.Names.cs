@@ -4,7 +4,9 @@
 // TaskRunnerCore, where all their callers stand, so that they shadow nothing outside the runner. Codes follow the runner's
 // own literals: an action result below 0 is an error (TaskRunnerCore.60's TrackImportProcess), 1 a success (.24, .25),
 // and a status index is the object kind signed by the outcome (1 web, 2 list, 3 folder, 4 item: .17, .18, .24). Texts are
-// placeholders holding their own name, as in Constants.cs.
+// placeholders holding their own name, as in Constants.cs. Outside the runner: the content protocol the file members take
+// (ApplicationProtocolLayerType), the migration state of 042's runner (.2: TaskRunner.MigrationState) and the log level
+// .15 writes with (CriticalityEnum, in the logging model namespace .15 imports).
 using System;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement

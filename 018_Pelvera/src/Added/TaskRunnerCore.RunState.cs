@@ -53,6 +53,35 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private int _totalListsCount;
         private int _totalWebsCount;
 
+        // The current action's record under the names the web cache (WebDetailsCache) fills it by while it creates the
+        // destination's site columns.
+        internal System.DateTime ActionTime
+        {
+            get { return _actionTime; }
+            set { _actionTime = value; }
+        }
+
+        internal string ActionName
+        {
+            get { return _actionName; }
+            set { _actionName = value; }
+        }
+
+#if MAIN_TASKRUNNERCORE
+        // _actionStatus is declared by .26, which is compiled with the main version's partials only.
+        internal string Actionstatus
+        {
+            get { return _actionStatus; }
+            set { _actionStatus = value; }
+        }
+#endif
+
+        internal string ActionRemarks
+        {
+            get { return _actionRemarks; }
+            set { _actionRemarks = value; }
+        }
+
         /// <summary>The module .12 writes its workflow and wiki page log lines under: the task's name.</summary>
         private string Label
         {

@@ -9,11 +9,6 @@
 // ExternalContentTypeDetails = 032's ColumnDetails and ExternalDetails.
 using Pelvera.SharePoint.Remoting;
 
-namespace FileShare
-{
-    // WebDetailsCache.cs imports this namespace; nothing of it is read.
-}
-
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     /// <summary>

@@ -5,7 +5,7 @@ using System.Resources;
 
 namespace Pelvera.XPlica.Exporting.Properties
 {
-    internal static class Resources
+    internal static partial class Resources
     {
         private static ResourceManager resourceManager;
 
@@ -97,7 +97,6 @@ namespace Pelvera.XPlica.Exporting.Properties
         internal static string ClientProcessReQueryCompleted => ResourceManager.GetString(nameof(ClientProcessReQueryCompleted), Culture);
         internal static string CommonMessages_Completed => ResourceManager.GetString(nameof(CommonMessages_Completed), Culture);
         internal static string CommonMessages_ErrorOccured => ResourceManager.GetString(nameof(CommonMessages_ErrorOccured), Culture);
-        internal static string Constants => ResourceManager.GetString(nameof(Constants), Culture);
         internal static string CreateUserGroupFailed => ResourceManager.GetString(nameof(CreateUserGroupFailed), Culture);
         internal static string CreatedByNotUpdated => ResourceManager.GetString(nameof(CreatedByNotUpdated), Culture);
         internal static string CreatedDateNotUpdated => ResourceManager.GetString(nameof(CreatedDateNotUpdated), Culture);
@@ -324,7 +323,6 @@ namespace Pelvera.XPlica.Exporting.Properties
         internal static string XPLICA_UNRESOLVED_USERS_SPLIT_STAGE => ResourceManager.GetString(nameof(XPLICA_UNRESOLVED_USERS_SPLIT_STAGE), Culture);
         internal static string XPLICA_UPLOAD_VALUES_UNRESOLVED_USERS => ResourceManager.GetString(nameof(XPLICA_UPLOAD_VALUES_UNRESOLVED_USERS), Culture);
         internal static string XPLICA_WARNING_MIG => ResourceManager.GetString(nameof(XPLICA_WARNING_MIG), Culture);
-        internal static string XPlicaStrings => ResourceManager.GetString(nameof(XPlicaStrings), Culture);
         internal static string XSSIGenaration => ResourceManager.GetString(nameof(XSSIGenaration), Culture);
     }
 }

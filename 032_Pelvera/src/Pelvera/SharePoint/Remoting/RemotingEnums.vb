@@ -373,6 +373,17 @@ Namespace Pelvera.SharePoint.Remoting
         ' this model connects to reports them, so the metadata-update pass (Update) checks the file out instead.
         CheckOutEnabledLibrary = 6
         Unversioned = 7
+        ' The names 018's runners (TaskRunnerCore.26, .39, .40, .44) and CAMLSettings compare a family with: the 2010 family by
+        ' its version number and as the 64-bit servers the server-service client (the runner's x64 updater) runs on, 2007 as
+        ' the 32-bit ones; 2016, which no server this model connects to reports; and a file system source (no server at all).
+        SPVersionFamily14 = SharePoint2010
+        X64 = SharePoint2010
+        X86 = SharePoint2007
+        SharePoint2016 = 8
+        SP16 = SharePoint2016
+        SharepointServer2016 = SharePoint2016
+        FileSystem = 9
+        File = FileSystem
     End Enum
 
     Public Enum SPVersionType

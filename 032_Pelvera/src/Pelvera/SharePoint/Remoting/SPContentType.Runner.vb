@@ -15,7 +15,7 @@ Namespace Pelvera.SharePoint.Remoting
         ''' <summary>The id of the site collection (its root web) the content type's web is in.</summary>
         Public ReadOnly Property SiteId() As Guid
             Get
-                If objParent Is Nothing Then Return Guid.Empty
+                If objParent Is Nothing OrElse objParent.TopRoot Is Nothing Then Return Guid.Empty
                 Return objParent.TopRoot.ID
             End Get
         End Property

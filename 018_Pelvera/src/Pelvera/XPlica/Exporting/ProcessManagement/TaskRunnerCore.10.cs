@@ -672,7 +672,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					// them. The outer catch then records an error.
 					UpdateNavigationLink(_sourceList.ParentWeb, _destinationList.ParentWeb, spDocumentFile.URL, destinationFile.URL);
 
-					if (_taskSettings.Webparts.option == ExistingWebpartSettings.Retain && _taskSettings.Webparts.pageWebparts == WebpartOptions.Migrate)
+					if (_taskSettings.Webparts.webPartAction == ExistingWebpartSettings.Retain && _taskSettings.Webparts.pageWebparts == WebpartOptions.Migrate)
 					{
 						if (_taskSettings.Webparts.webPartAction != ExistingWebpartSettings.Retain || (_taskSettings.Webparts.webPartAction == ExistingWebpartSettings.Retain && !destinationFile.IsWebPartPage))
 						{
@@ -821,7 +821,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 					// When versions were buffered, they are tracked here only once the latest
 					// version has been processed, so all rows come out together.
-					if ((_taskSettings.Webparts.option == ExistingWebpartSettings.Retain && _taskSettings.Webparts.pageWebparts == WebpartOptions.Migrate) || (_taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate) && ((int)_sourceList.ParentWeb.Version.VersionFamily > 0))
+					if ((_taskSettings.Webparts.webPartAction == ExistingWebpartSettings.Retain && _taskSettings.Webparts.pageWebparts == WebpartOptions.Migrate) || (_taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate) && ((int)_sourceList.ParentWeb.Version.VersionFamily > 0))
 					{
 						if (!string.IsNullOrEmpty(_itemStatus))
 						{
@@ -878,7 +878,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						// Earlier versions are buffered instead of tracked, so that the
 						// latest-version call can emit them after web parts and permissions.
-						if (_taskSettings.Webparts.option == ExistingWebpartSettings.Retain && _taskSettings.Webparts.pageWebparts == WebpartOptions.Migrate || (_taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate) && ((int)_sourceList.ParentWeb.Version.VersionFamily > 0))
+						if (_taskSettings.Webparts.webPartAction == ExistingWebpartSettings.Retain && _taskSettings.Webparts.pageWebparts == WebpartOptions.Migrate || (_taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate) && ((int)_sourceList.ParentWeb.Version.VersionFamily > 0))
 						{
 							ActionVersionDetails versionDetails = new ActionVersionDetails(_actionDestination, _actionSourceItemName, _actionDestinationItemName, _actionSourceFileVersion, _actionDestinationFileVersion, _actionFileSize, _itemStatus, _actionRemarks, _itemResult);
 							_actionVersionDetails.Add(versionDetails);

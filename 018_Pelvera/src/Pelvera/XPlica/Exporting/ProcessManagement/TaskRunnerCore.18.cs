@@ -252,7 +252,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 foreach (Field field in _sourceList.GetFields())
                                 {
-                                    if (field.IsSiteColumn())
+                                    if (field.IsSiteColumn)
                                     {
                                         // A field is tracked unless the source is an OW15-or-later
                                         // Office 365 site and the destination is neither above

@@ -166,7 +166,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     case TaskDescription.FileToSPListMigration:
                         // With retry set to All, the source is the internal retry file with no
                         // sheet name; otherwise it is the batch file and its sheet.
-                        if (_taskSettings.retry.option == RetryOption.All)
+                        if (_taskSettings.retry.option == RetryOptions.Yes)
                         {
                             filepath1 = _taskSettings.BatchOptions.InternalItemsToRetryFile;
                         }
@@ -177,7 +177,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         break;
                     case TaskDescription.FileToSPLibMigration:
-                        if (_taskSettings.retry.option == RetryOption.All)
+                        if (_taskSettings.retry.option == RetryOptions.Yes)
                         {
                             filepath1 = _taskSettings.BatchOptions.InternalItemsToRetryFile;
                         }
@@ -188,7 +188,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         break;
                     case TaskDescription.FileToCSFileListMigration:
-                        if (_taskSettings.retry.option == RetryOption.All)
+                        if (_taskSettings.retry.option == RetryOptions.Yes)
                         {
                             filepath1 = _taskSettings.BatchOptions.InternalItemsToRetryFile;
                         }
@@ -199,7 +199,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         break;
                     case TaskDescription.FileToCSFileLibMigration:
-                        if (_taskSettings.retry.option == RetryOption.All)
+                        if (_taskSettings.retry.option == RetryOptions.Yes)
                         {
                             filepath1 = _taskSettings.BatchOptions.InternalItemsToRetryFile;
                         }

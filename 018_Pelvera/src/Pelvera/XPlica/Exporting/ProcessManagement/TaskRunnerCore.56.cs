@@ -140,9 +140,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             try
             {
                 
-                // With retry set to None, the internal retry file is read. Any other retry option
+                // With retry set to CurrentJob (a retry of this job), the internal retry file is read. Any other retry option
                 // reads the batch file. Both use the same sheet name.
-                if (_taskSettings.retry.option != RetryOptions.None)
+                if (_taskSettings.retry.option != RetryOptions.CurrentJob)
                 {
                     // The item count from the batch file is stored in _importSourceCount.
                     if (_taskSettings.ExportItems.IsValidMetadataTable(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out _importSourceCount))
@@ -548,7 +548,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // A field is aligned only when its destination copy is writable and the source
                     // list has a field with the same internal name. Other fields keep their
                     // current settings.
-                    if (!_sourceField.IsReadOnly() && _sourceList.GetFields().GetByInternalName(_destinationField.GetTitle()) != null)
+                    if (!_sourceField.IsReadOnly && _sourceList.GetFields().GetByInternalName(_destinationField.GetTitle()) != null)
                     {
                         XPlicaField _oSrcField = _sourceList.GetFields()
                            .GetByInternalName(_destinationField.GetTitle());

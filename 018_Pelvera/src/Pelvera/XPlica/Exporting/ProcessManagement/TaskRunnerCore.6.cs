@@ -28,7 +28,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // Destinations at Sp2010 or later are written through CSOM in this branch. Older
                 // destinations go through the web-service updater in the else branch below.
-                if ((int)_destinationList.SharepointSiteVersion >= (int)SharepointVersion.Sp2010)
+                if ((int)_destinationList.SharepointSiteVersion >= (int)SPVersionFamily.SP2010)
                 {
                     // Items that inherit are skipped up front only when the source is also Sp2010
                     // or later. For older sources, itemHasUniquerole is filled in by
@@ -36,7 +36,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // call.
                     if (_taskSettings.PermissionSettings.migratePermissionsRegardLessOfInheritance ==
                         SPPermissionSettings.ListInheritanceOption.MaintainAsInSource &&
-                        (int)_sourceList.SharepointSiteVersion >= (int)SharepointVersion.Sp2010 &&
+                        (int)_sourceList.SharepointSiteVersion >= (int)SPVersionFamily.SP2010 &&
                         !itemHasUniquerole)
                     {
                         return true;
@@ -68,7 +68,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         _destinationContext.ExecuteQuery();
 
                         if (
-                            (int)_sourceList.SharepointSiteVersion >= (int)SharepointVersion.Sp2010)
+                            (int)_sourceList.SharepointSiteVersion >= (int)SPVersionFamily.SP2010)
                         {
                             //break inheritance
                             destinationItem.BreakRoleInheritance(false, false);
@@ -99,7 +99,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             _canProceedItemMigration = true;
                         }
                         else if (
-                           (int)_sourceList.SharepointSiteVersion < (int)SharepointVersion.Sp2010 && _x64updaterSource != null)
+                           (int)_sourceList.SharepointSiteVersion < (int)SPVersionFamily.SP2010 && _x64updaterSource != null)
                         {
                             // indexCount and canRetry are passed by ref.
                             // GetAssociatedPermissionBindings can use them to resume a partial

@@ -12,7 +12,6 @@ using Pelvera.XPlica.Exporting.SOM;
 using Pelvera.Windows.Application.Logging;
 
 using Pelvera.XPlica.Exporting.Model;
-using FileShare;
 using Pelvera.SharePoint.Remoting;
 using Microsoft.SharePoint.Client.Taxonomy;
 using XPlicaUsersAndPermissionManagement = Pelvera.XPlica.Exporting.XPlicaListManagement;
