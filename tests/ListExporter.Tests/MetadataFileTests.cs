@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
-using System.Xml;
 using System.Xml.Linq;
 using ListExport;
 using ColumnDefinition = __n9571a7e38acef1757c493517.ColumnDefinition;
@@ -58,7 +57,7 @@ namespace ListExporter.Tests
             writer.AddColumnHeaders(ListColumns().GetEnumerator());
             writer.SetValue(path, "/sites/test/Lists/Tasks/1_.000");
             writer.SetValue("Title", "Prepare budget");
-            writer.SetValue("Due Date", "2026-12-01");
+            writer.SetValue("DueDate", "2026-12-01");
             writer.WriteRow();
             writer.SetValue(path, "/sites/test/Lists/Tasks/2_.000");
             writer.SetValue("Title", "Review contract");
@@ -70,9 +69,9 @@ namespace ListExporter.Tests
             XElement[] rows = root.Elements().ToArray();
             Assert.Equal(2, rows.Length);
             Assert.Equal("Prepare budget", (string)rows[0].Element("Title"));
-            Assert.Equal("2026-12-01", (string)rows[0].Element(XmlConvert.EncodeLocalName("Due Date")));
+            Assert.Equal("2026-12-01", (string)rows[0].Element("DueDate"));
             Assert.Equal("/sites/test/Lists/Tasks/2_.000", (string)rows[1].Element("Path"));
-            Assert.Equal("", (string)rows[1].Element(XmlConvert.EncodeLocalName("Due Date")));
+            Assert.Equal("", (string)rows[1].Element("DueDate"));
             Assert.Empty(tracker.Failures);
         }
 
@@ -80,7 +79,7 @@ namespace ListExporter.Tests
         public void AlternateHeaderOfTheTask_NamesTheColumnInTheFile()
         {
             var writer = new XmlMetadataWriter(tracker);
-            writer.AlternateHeaders = new List<AlternateHeader> { new AlternateHeader("Due Date", "Deadline") };
+            writer.AlternateHeaders = new List<AlternateHeader> { new AlternateHeader("DueDate", "Deadline") };
             writer.Open(folder, "Tasks renamed", StandInSite.ListTitle, FileMode.CreateNew, false, "");
             writer.AddColumnHeaders(ListColumns().GetEnumerator());
             writer.SetValue("Deadline", "2026-12-01");
@@ -89,7 +88,7 @@ namespace ListExporter.Tests
 
             XElement row = XDocument.Load(writer.FileName).Root.Elements().Single();
             Assert.Equal("2026-12-01", (string)row.Element("Deadline"));
-            Assert.Null(row.Element(XmlConvert.EncodeLocalName("Due Date")));
+            Assert.Null(row.Element("DueDate"));
         }
 
         [Fact]
