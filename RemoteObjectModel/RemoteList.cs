@@ -160,7 +160,7 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>A field (column) of a remote list.</summary>
-    public class __nd840af5e531319a76129f339
+    public partial class __nd840af5e531319a76129f339
     {
         private readonly SPField _field;
 

@@ -224,3 +224,5 @@ namespace Pelvera.SharePoint.Importing.ImportingService { }
 namespace Pelvera.SharePoint.Remoting.Web { }
 namespace Pelvera.XPlica.Exporting.XPlicaListManagement12.Attribute { }
 namespace Pelvera.XPlica.Exporting.Metadata { }
+// The same for the other version's folders (BdcFields' RemoteAuthenticator).
+namespace Hosting { }

@@ -1,8 +1,8 @@
 namespace MetadataImport {
 	using System;
 	using System.Data;
-	using Pelvera.BrivoLix.Importing.Model;
-	using Pelvera.BrivoLix.Importing.Remoting;
+	using Pelvera.Dockit.Importing.Model;
+	using Pelvera.Dockit.Importing.Remoting;
 	
 	
 	/// <summary>

@@ -12,6 +12,7 @@ namespace Resources
         internal static string bot() { return nameof(bot); }
         internal static string bpe() { return nameof(bpe); }
         internal static string ccw() { return nameof(ccw); }
+        internal static string cxk() { return nameof(cxk); }
         internal static string czz() { return nameof(czz); }
         internal static string dac() { return nameof(dac); }
         internal static string dad() { return nameof(dad); }

@@ -105,7 +105,7 @@ namespace App.Importing
         /// Traversal uses a field declared in another part of this partial class and keeps that
         /// field's default value.
         /// </summary>
-        public DocumentExporter.FolderTraversalOption Traversal
+        public Pelvera.Dockit.Importing.ProcessManagement.FolderTraversalOption Traversal
         {
             get { return v7lf2Z; }
             set { v7lf2Z = value; }

@@ -73,7 +73,7 @@ namespace App.Importing
             get { return rm; }
             set { rm = value; }
         }
-        public __n9571a7e38acef1757c493517.FileIdentity Body
+        public FileIdentity Body
         {
             get { return rl; }
             set { rl = value; }

@@ -48,7 +48,7 @@ namespace App.Importing
         /// <summary>
         /// Mappings keys use CacheKey, so lookups depend on that type's equality rules.
         /// </summary>
-        public System.Collections.Generic.Dictionary<__n9571a7e38acef1757c493517.CacheKey, System.Collections.Specialized.StringCollection> Mappings
+        public System.Collections.Generic.Dictionary<CacheKey, System.Collections.Specialized.StringCollection> Mappings
         {
             get { return pr; }
             set { pr = value; }

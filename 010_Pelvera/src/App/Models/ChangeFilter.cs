@@ -14,7 +14,7 @@ namespace App.Models
 			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.deo(), typeof(bool), "", MappingType.Attribute));
 			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.den(), typeof(bool), "", MappingType.Attribute));
 			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.dem(), typeof(bool), "", MappingType.Attribute));
-			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.del(), typeof(ChangeFilter.ChangedTypes), "", MappingType.Attribute));
+			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.del(), typeof(Pelvera.XPlica.Exporting.Model.ChangedTypes), "", MappingType.Attribute));
 			this.__nfe022c77cf1889b12ae4fc92.Columns.Add(new DataColumn(Resources.Messages.bxq(), typeof(string), "", MappingType.Attribute));
 		}
 
@@ -150,20 +150,20 @@ namespace App.Models
 			}
 		}
 
-		public ChangeFilter.ChangedTypes ChangedWithin
+		public Pelvera.XPlica.Exporting.Model.ChangedTypes ChangedWithin
 		{
 			get
 			{
 				if (!base.__n454c6f140f66666ed64a6c90())
 				{
-					return ChangeFilter.ChangedTypes.ThisWeek;
+					return Pelvera.XPlica.Exporting.Model.ChangedTypes.ThisWeek;
 				}
 				this.QcuuO = Resources.Messages.del();
 				if (!DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]))
 				{
-					return (ChangeFilter.ChangedTypes)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
+					return (Pelvera.XPlica.Exporting.Model.ChangedTypes)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
 				}
-				return ChangeFilter.ChangedTypes.ThisWeek;
+				return Pelvera.XPlica.Exporting.Model.ChangedTypes.ThisWeek;
 			}
 			set
 			{

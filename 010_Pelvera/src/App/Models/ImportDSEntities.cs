@@ -3,6 +3,7 @@ using System.Data;
 using ExportContracts;
 using Resources;
 using Pelvera.Dockit.Importing.Model;
+using static Pelvera.Dockit.Importing.Model.FileOptions;
 using Pelvera.Dockit.Importing;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Microsoft.SharePoint.Client;

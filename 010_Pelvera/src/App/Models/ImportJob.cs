@@ -28,9 +28,9 @@ namespace App.Models
         private MetadataImportSettings sourceSettings;
         private SettingsRow settingsRow;
         private ImportOptions importOptions;
-        private global::ImportJob loader;
-        private a.OutputSettings outputSettings;
-        private a.PermissionSettings permissionSettings;
+        private Export.Data.MetadataWriter loader;
+        private a.ConnectionSettings outputSettings;
+        private App.Permissions.PermissionSettings permissionSettings;
         private bool isMetadataModified;
         private bool copyAttachmentsOnSave;
         private MetadataWriter metadataWriter;
@@ -123,7 +123,7 @@ namespace App.Models
         /// <summary>
         /// Gets the loader; it is created on first use.
         /// </summary>
-        public global::ImportJob Loader
+        public Export.Data.MetadataWriter Loader
         {
             get
             {
@@ -138,7 +138,7 @@ namespace App.Models
         /// <summary>
         /// Gets the output settings; they are created on first use.
         /// </summary>
-        public a.OutputSettings Output
+        public a.ConnectionSettings Output
         {
             get
             {
@@ -150,7 +150,7 @@ namespace App.Models
             }
         }
 
-        public a.PermissionSettings Validation
+        public App.Permissions.PermissionSettings Validation
         {
             get { return permissionSettings; }
         }
@@ -782,45 +782,45 @@ namespace App.Models
         /// <param name="path">The path with the option suffix.</param>
         /// <param name="folderPath">Receives the path without the suffix.</param>
         /// <returns>The folder traversal option.</returns>
-        public DocumentImport.ImportTask.FolderTraversalOption ParseFolderTraversalOption(string path, ref string folderPath)
+        public FolderTraversalOption ParseFolderTraversalOption(string path, ref string folderPath)
         {
             // Suffixes are tested in the order box, boc, boy, bpc, and the first match wins. The
             // option is cut off at the last Messages.bfd() in the path. A path with none of the
             // suffixes comes back unchanged as AllFilesAndFolders. A matching path without bfd, or
             // a null path, throws inside and is logged, falling back to AllFilesAndFolders with
             // folderPath set to path.
-            DocumentImport.ImportTask.FolderTraversalOption option = DocumentImport.ImportTask.FolderTraversalOption.AllFilesAndFolders;
+            FolderTraversalOption option = FolderTraversalOption.AllFilesAndFolders;
             try
             {
                 if (path.EndsWith(Messages.box()))
                 {
-                    option = DocumentImport.ImportTask.FolderTraversalOption.AllFilesAndFolders;
+                    option = FolderTraversalOption.AllFilesAndFolders;
                     folderPath = path.Substring(0, path.LastIndexOf(Messages.bfd()));
                 }
                 else if (path.EndsWith(Messages.boc()))
                 {
-                    option = DocumentImport.ImportTask.FolderTraversalOption.FoldersOnly;
+                    option = FolderTraversalOption.FoldersOnly;
                     folderPath = path.Substring(0, path.LastIndexOf(Messages.bfd()));
                 }
                 else if (path.EndsWith(Messages.boy()))
                 {
-                    option = DocumentImport.ImportTask.FolderTraversalOption.FilesOnly;
+                    option = FolderTraversalOption.FilesOnly;
                     folderPath = path.Substring(0, path.LastIndexOf(Messages.bfd()));
                 }
                 else if (path.EndsWith(Messages.bpc()))
                 {
-                    option = DocumentImport.ImportTask.FolderTraversalOption.TopLevelFilesOnly;
+                    option = FolderTraversalOption.TopLevelFilesOnly;
                     folderPath = path.Substring(0, path.LastIndexOf(Messages.bfd()));
                 }
                 else
                 {
-                    option = DocumentImport.ImportTask.FolderTraversalOption.AllFilesAndFolders;
+                    option = FolderTraversalOption.AllFilesAndFolders;
                     folderPath = path;
                 }
             }
             catch (Exception ex)
             {
-                option = DocumentImport.ImportTask.FolderTraversalOption.AllFilesAndFolders;
+                option = FolderTraversalOption.AllFilesAndFolders;
                 folderPath = path;
                 ActiveErrorLogWriter.WriteToLog(Messages.ben(), Messages.bvv(), ex.Message);
             }
@@ -892,7 +892,7 @@ namespace App.Models
             configOptions = new ConfigOptions();
             optionsTable = new ImportOptionsTable();
             moveSettings = new MoveSettings();
-            permissionSettings = new a.PermissionSettings();
+            permissionSettings = new App.Permissions.PermissionSettings();
             keyTable = new KeyTable();
             changeFilter = new ChangeFilter();
             base.GUYpNZ().Tables.Add(sourceTable.Table);
@@ -958,7 +958,7 @@ namespace App.Models
         /// </summary>
         public void InitializeMetadataLoader()
         {
-            loader = new global::ImportJob(base.__n092b58ae8835945738faf618());
+            loader = new Export.Data.MetadataWriter(base.__n092b58ae8835945738faf618());
             loader.dhu = base.__n935c461d61014fb1406ceab9();
             loader.dht = this;
             if (!IsPagedRead)
@@ -969,7 +969,7 @@ namespace App.Models
 
         public void InitializeOutputSettings()
         {
-            outputSettings = new a.OutputSettings();
+            outputSettings = new a.ConnectionSettings();
             // dgs is set only when the base returns a non-empty value. Otherwise OutputSettings
             // keeps its own default.
             if (!string.IsNullOrEmpty(base.PF7lmZ()))

@@ -7,6 +7,7 @@ using System.IO;
 using System.Text;
 using System.Web;
 using Pelvera.Dockit.Importing.ProcessManagement;
+using Messages = Resources.Messages;
 
 namespace App.Models
 {

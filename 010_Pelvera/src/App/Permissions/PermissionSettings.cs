@@ -2,6 +2,7 @@ using System;
 using System.CodeDom.Compiler;
 using System.Data;
 using Pelvera.DocKIT;
+using Pelvera.Dockit;
 
 namespace App.Permissions
 {

@@ -13,9 +13,9 @@ namespace Export.Data {
         /// </summary>
         internal BufferingSettings() {
             this.__nfe022c77cf1889b12ae4fc92 = new global::System.Data.DataTable(FieldNames.bbg());
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbe(), typeof(global::Export.Data.BufferingSettings.ExistingFileSettingsOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbd(), typeof(global::Export.Data.BufferingSettings.CheckedOutUserOptions), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbc(), typeof(global::Export.Data.BufferingSettings.DocumentStatusOptions), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbe(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbd(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbc(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions), "", System.Data.MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbb(), typeof(string), "", System.Data.MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bba(), typeof(int), "", System.Data.MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.baz(), typeof(bool), "", System.Data.MappingType.Attribute));
@@ -23,7 +23,7 @@ namespace Export.Data {
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bax(), typeof(string), "", System.Data.MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bav(), typeof(string), "", System.Data.MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bau(), typeof(long), "", System.Data.MappingType.Attribute));
-            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbf(), typeof(global::Export.Data.BufferingSettings.CheckinCommentsOptions), "", System.Data.MappingType.Attribute));
+            __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bbf(), typeof(global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions), "", System.Data.MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bat(), typeof(string), "", System.Data.MappingType.Attribute));
             __nfe022c77cf1889b12ae4fc92.Columns.Add(new System.Data.DataColumn(FieldNames.bas(), typeof(string), "", System.Data.MappingType.Attribute));
         }
@@ -42,18 +42,18 @@ namespace Export.Data {
         /// The enum member with value 0 is stored as an empty cell. An empty cell reads back as
         /// None.
         /// </summary>
-        public global::Export.Data.BufferingSettings.CheckinCommentsOptions CheckinComments {
+        public global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions CheckinComments {
             get {
                 // When __n454c6f140f66666ed64a6c90() returns false, every getter returns its
                 // default without touching the row.
                 if (!(__n454c6f140f66666ed64a6c90())) {
-                    return global::Export.Data.BufferingSettings.CheckinCommentsOptions.None;
+                    return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions.None;
                 }
                 QcuuO = FieldNames.bbf();
                 if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
-                    return global::Export.Data.BufferingSettings.CheckinCommentsOptions.None;
+                    return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions.None;
                 }
-                return ((global::Export.Data.BufferingSettings.CheckinCommentsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckinCommentsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
             }
             set {
                 // Every setter calls this before writing to the row.
@@ -72,16 +72,16 @@ namespace Export.Data {
         /// The enum member with value 0 is stored as an empty cell. An empty cell reads back as
         /// DontOverwrite.
         /// </summary>
-        public global::Export.Data.BufferingSettings.ExistingFileSettingsOptions ExistingFileSettings {
+        public global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions ExistingFileSettings {
             get {
                 if (!(__n454c6f140f66666ed64a6c90())) {
-                    return global::Export.Data.BufferingSettings.ExistingFileSettingsOptions.DontOverwrite;
+                    return global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.DontOverwrite;
                 }
                 QcuuO = FieldNames.bbe();
                 if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
-                    return global::Export.Data.BufferingSettings.ExistingFileSettingsOptions.DontOverwrite;
+                    return global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions.DontOverwrite;
                 }
-                return ((global::Export.Data.BufferingSettings.ExistingFileSettingsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.ExistingFileSettingsOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -99,16 +99,16 @@ namespace Export.Data {
         /// The enum member with value 0 is stored as an empty cell. An empty cell reads back as
         /// LeaveAsIs.
         /// </summary>
-        public global::Export.Data.BufferingSettings.CheckedOutUserOptions CheckedOutUser {
+        public global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions CheckedOutUser {
             get {
                 if (!(__n454c6f140f66666ed64a6c90())) {
-                    return global::Export.Data.BufferingSettings.CheckedOutUserOptions.LeaveAsIs;
+                    return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs;
                 }
                 QcuuO = FieldNames.bbd();
                 if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
-                    return global::Export.Data.BufferingSettings.CheckedOutUserOptions.LeaveAsIs;
+                    return global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs;
                 }
-                return ((global::Export.Data.BufferingSettings.CheckedOutUserOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.CheckedOutUserOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
@@ -127,23 +127,23 @@ namespace Export.Data {
         /// CheckIn survives a round trip. When __n454c6f140f66666ed64a6c90() returns false, this
         /// getter returns CheckOut instead.
         /// </summary>
-        public global::Export.Data.BufferingSettings.DocumentStatusOptions DocumentStatus {
+        public global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions DocumentStatus {
             get {
                 if (!(__n454c6f140f66666ed64a6c90())) {
-                    return global::Export.Data.BufferingSettings.DocumentStatusOptions.CheckOut;
+                    return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckOut;
                 }
                 QcuuO = FieldNames.bbc();
                 if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
-                    return global::Export.Data.BufferingSettings.DocumentStatusOptions.CheckIn;
+                    return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn;
                 }
-                return ((global::Export.Data.BufferingSettings.DocumentStatusOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
+                return ((global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)(__nbfcebf0c7665626a77e0be88[QcuuO]));
             }
             set {
                 __n444fcef151d2d7ece3fc9587();
                 QcuuO = FieldNames.bbc();
                 // The test is against the CheckIn member, not against zero as in the other enum
                 // setters.
-                if ((value == global::Export.Data.BufferingSettings.DocumentStatusOptions.CheckIn)) {
+                if ((value == global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn)) {
                     __nbfcebf0c7665626a77e0be88[QcuuO] = global::System.Convert.DBNull;
                 }
                 else {

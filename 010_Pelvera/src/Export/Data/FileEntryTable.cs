@@ -11,7 +11,7 @@ namespace Export.Data
     /// Holds one DataTable of file entries. Rows come in through AddEntry or LoadFromXml and go out
     /// through RemoveEntry, ClearEntries or ExportToFile.
     /// </summary>
-    public class FileEntryTable
+    public partial class FileEntryTable
     {
         private DataTable entries;
         private string xmlFilePath = string.Empty;

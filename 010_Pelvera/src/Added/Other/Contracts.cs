@@ -1,0 +1,172 @@
+// The other version's base classes of its settings tables and import projects (namespaces Contracts and Evaluation),
+// missing from the first commit. A settings table is the shared DocKIT library's SingleRowTable (one working row
+// of one DataTable) under the names the other version's tables (Export.Data, MetadataImport) read it by: each name
+// below is one of its three members (the table, the row, the current column name) or its two row checks.
+using System.Data;
+
+namespace Contracts
+{
+    /// <summary>A settings table of one row (Export.Data's ColumnMappingSettings, BufferingSettings, MoveRuleTable …).</summary>
+    public abstract class EditableRowBase : Pelvera.DocKIT.SingleRowTable
+    {
+        /// <summary>The table (ColumnMappingSettings, SiteConnectionSettings, ImportJob).</summary>
+        public DataTable Table
+        {
+            get { return m_DataTable; }
+            protected set { m_DataTable = value; }
+        }
+
+        /// <summary>The table (BufferingSettings, DocumentMetadataRow, _data_declarations).</summary>
+        protected DataTable __nfe022c77cf1889b12ae4fc92
+        {
+            get { return m_DataTable; }
+            set { m_DataTable = value; }
+        }
+
+        /// <summary>The working row.</summary>
+        protected DataRow Row
+        {
+            get { return m_DataRow; }
+        }
+
+        protected DataRow __nbfcebf0c7665626a77e0be88
+        {
+            get { return m_DataRow; }
+        }
+
+        /// <summary>The column the accessor reads or writes next.</summary>
+        protected string ColumnName
+        {
+            get { return m_FieldName; }
+            set { m_FieldName = value; }
+        }
+
+        protected string QcuuO
+        {
+            get { return m_FieldName; }
+            set { m_FieldName = value; }
+        }
+
+        /// <summary>True when the table holds a row (the first one becomes the working row).</summary>
+        protected bool HasRow()
+        {
+            return rowExists;
+        }
+
+        protected bool __n454c6f140f66666ed64a6c90()
+        {
+            return rowExists;
+        }
+
+        /// <summary>Adds the working row when the table holds none.</summary>
+        protected void EnsureRow()
+        {
+            checkAndCreateRow();
+        }
+
+        protected void __n444fcef151d2d7ece3fc9587()
+        {
+            checkAndCreateRow();
+        }
+    }
+
+    /// <summary>
+    /// An import project (Export.Data's ImportJob and MetadataDataSet; MetadataImport's ImportDocument and ExportJob
+    /// through TemplateHost and Evaluation's project base): the shared DocKIT library's task settings base TaskBase
+    /// (its settings DataSet built by GenerateStructure, read and saved in the task's folder) under the names these
+    /// projects call it by. Save writes only when the project is marked to be saved.
+    /// </summary>
+    public abstract class DataProjectBase : Pelvera.DocKIT.TaskBase
+    {
+        private bool dirty;
+
+        protected DataProjectBase(string taskName, string taskType) : base(taskName, taskType)
+        {
+        }
+
+        public override bool Save()
+        {
+            if (!dirty)
+            {
+                return true;
+            }
+            dirty = false;
+            return base.Save();
+        }
+
+        public DataSet GetDataSet()
+        {
+            return SettingsDataSet;
+        }
+
+        /// <summary>The saved settings to read ("" for a task not saved yet).</summary>
+        public string GetFilePath()
+        {
+            return System.IO.File.Exists(DetailsFilePath) ? DetailsFilePath : "";
+        }
+
+        public string GetProjectType()
+        {
+            return TaskType;
+        }
+
+        /// <summary>Marks the project to be written by the next Save (MetadataDataSet).</summary>
+        public void SetDirty(bool value)
+        {
+            dirty = value;
+        }
+
+        /// <summary>The same mark under the name Export.Data's ImportJob sets it by.</summary>
+        public void SetSave(bool value)
+        {
+            dirty = value;
+        }
+    }
+
+    /// <summary>The import status that DocumentExporter (App.Importing) reports through.</summary>
+    public interface IImportStatus
+    {
+    }
+
+    /// <summary>A source of rows to import (Export.Data's ImportJob, MetadataImport's ImportDocument and ExportJob).</summary>
+    public interface IImportSource
+    {
+    }
+}
+
+namespace Evaluation
+{
+    /// <summary>MetadataImport's settings table of one row (ImportOptions2, MoveRuleTable), under its own names too.</summary>
+    public abstract class RecordBase : Contracts.EditableRowBase
+    {
+        protected DataTable tableCopy
+        {
+            get { return m_DataTable; }
+            set { m_DataTable = value; }
+        }
+
+        protected DataRow objectMapping
+        {
+            get { return m_DataRow; }
+        }
+
+        protected string posMapping
+        {
+            get { return m_FieldName; }
+            set { m_FieldName = value; }
+        }
+    }
+
+    /// <summary>MetadataImport's import project (ExportJob).</summary>
+    public abstract class __n41d8c464ee4d97ccfcd2343d : Contracts.DataProjectBase
+    {
+        protected __n41d8c464ee4d97ccfcd2343d(string projectName, string structureXml) : base(projectName, structureXml)
+        {
+        }
+    }
+
+    /// <summary>Lets a running export job be cancelled (DocumentImporter).</summary>
+    public interface IJobCancellation
+    {
+    }
+}

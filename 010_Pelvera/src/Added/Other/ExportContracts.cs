@@ -1,0 +1,80 @@
+// The other version's settings bases (namespace ExportContracts), missing from the first commit. Its typed settings
+// tables (App.Models, App.Permissions) keep one row like Contracts' EditableRowBase (DocKIT's SingleRowTable); its
+// import task settings (App.Models.ImportJob, MetadataImportSet) are DocKIT task settings (TaskBase: task name and type, GenerateStructure, Save); its product
+// settings (ExportWriter: the list delimiter) are DocKIT's ProductSettings, and its file connection builder is DocKIT's
+// FileInfoFetcher.
+using System.Data;
+using Pelvera.DocKIT;
+
+namespace ExportContracts
+{
+    /// <summary>A settings table with one working row: the other version's one-row table (Contracts.EditableRowBase,
+    /// DocKIT's SingleRowTable), with the names App.Models' tables (SettingsRow, OptionsRow) read it by too.</summary>
+    public abstract class SettingsRecord : Contracts.EditableRowBase
+    {
+        protected DataTable dataTable { get { return m_DataTable; } set { m_DataTable = value; } }
+        protected DataRow dataRow { get { return m_DataRow; } }
+        protected string columnName { get { return m_FieldName; } set { m_FieldName = value; } }
+    }
+
+    /// <summary>An import task's settings: DocKIT's task settings base, with the names App.Models' task settings read
+    /// it by (Export.Data's ImportJob reads the same as GetDataSet, GetProcessType, GetTaskIdentification and
+    /// GetTaskDirectory).</summary>
+    public abstract class ImportTaskBase : TaskBase
+    {
+        protected ImportTaskBase(string taskName, string taskType) : base(taskName, taskType)
+        {
+        }
+
+        /// <summary>The task's settings tables.</summary>
+        protected DataSet GUYpNZ()
+        {
+            return Dataset;
+        }
+
+        /// <summary>The task type.</summary>
+        protected string __n092b58ae8835945738faf618()
+        {
+            return TaskType;
+        }
+
+        /// <summary>The task name, which identifies the task.</summary>
+        protected string __n935c461d61014fb1406ceab9()
+        {
+            return TaskName;
+        }
+
+        /// <summary>The task's folder.</summary>
+        protected string __ne2ec5b4b2793b45b589e2862()
+        {
+            return TaskSettingsFolderPath;
+        }
+    }
+
+    /// <summary>What the other version's import task (DocumentImport ImportTask) offers as a column writer; its callers
+    /// use no member of it.</summary>
+    public interface IColumnWriter
+    {
+    }
+
+    /// <summary>The product's settings (DocKIT's ProductSettings), read by the other version's import task for the list
+    /// delimiter.</summary>
+    public class ExportWriter : ProductSettings
+    {
+        /// <summary>The delimiter of the list files.</summary>
+        public string __n7ad174279e48c03a8958ff8e()
+        {
+            return JetTextDelimiter;
+        }
+    }
+
+    /// <summary>Builds the OLE DB connection string of a batch or metadata file (DocKIT's FileInfoFetcher).</summary>
+    public static class FileConnectionBuilder
+    {
+        /// <summary>The connection string of the file; the table/sheet name to read comes back in tableName.</summary>
+        public static string PNbtMZ(string filePath, ref string tableName)
+        {
+            return FileInfoFetcher.GenerateConnectionString(filePath, ref tableName);
+        }
+    }
+}

@@ -1,0 +1,26 @@
+// Export.Data's FileEntryTable under the names App.Models' ImportJob reads it by (it names the class MetadataWriter;
+// see the project file): the export path, the export and the load. Missing from the first commit.
+namespace Export.Data
+{
+    public partial class FileEntryTable
+    {
+        /// <summary>The file ExportToFile writes (ExportPath).</summary>
+        public string ISAgWZ
+        {
+            get { return exportPath; }
+            set { exportPath = value; }
+        }
+
+        /// <summary>Writes the entries to ISAgWZ (ExportToFile).</summary>
+        public void fy()
+        {
+            ExportToFile();
+        }
+
+        /// <summary>Reads the entries from the task's file (LoadFromXml).</summary>
+        public bool JBM4O()
+        {
+            return LoadFromXml();
+        }
+    }
+}

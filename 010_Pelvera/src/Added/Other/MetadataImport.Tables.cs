@@ -1,0 +1,124 @@
+// MetadataImport's import project base, its settings tables and the handlers it creates for a working mode
+// (ImportDocument, ExportJob), missing from the first commit.
+namespace MetadataImport
+{
+    /// <summary>The import project that ImportDocument is (a target's name and type).</summary>
+    public abstract class TemplateHost : Contracts.DataProjectBase
+    {
+        protected TemplateHost(string targetName, string targetType) : base(targetName, targetType)
+        {
+        }
+    }
+
+    public class DataTableSchema : Evaluation.RecordBase
+    {
+    }
+
+    public class ConnectionTableSchema : Evaluation.RecordBase
+    {
+    }
+
+    public class ImportOptions : Evaluation.RecordBase
+    {
+    }
+
+    public class SourceTable : Evaluation.RecordBase
+    {
+    }
+
+    public class DestinationTable : Evaluation.RecordBase
+    {
+    }
+
+    public class QueryContext : Evaluation.RecordBase
+    {
+    }
+
+    public class FlagRecord : Evaluation.RecordBase
+    {
+    }
+
+    /// <summary>The column mapping's stored values (ImportOptions2.Values).</summary>
+    public class ValueStore : Evaluation.RecordBase
+    {
+    }
+
+    /// <summary>Writes the export files of a working mode.</summary>
+    public class ExportFileHandler
+    {
+        public ExportFileHandler(string workingMode)
+        {
+        }
+    }
+
+    /// <summary>Writes the project's data of a working mode.</summary>
+    public class DataWriter
+    {
+        public DataWriter(string workingMode)
+        {
+        }
+    }
+
+    /// <summary>Connects to the source of a working mode.</summary>
+    public class SourceConnector
+    {
+        public SourceConnector(string workingMode)
+        {
+        }
+    }
+
+    /// <summary>ExportJob's exporter of a working mode.</summary>
+    public class OAM3I
+    {
+        public OAM3I(string workingMode)
+        {
+        }
+    }
+}
+
+namespace a
+{
+    public class FileLocator : Contracts.EditableRowBase
+    {
+    }
+
+    public class ProfileSchema : Contracts.EditableRowBase
+    {
+    }
+
+    public class ConnectionSettings : Contracts.EditableRowBase
+    {
+    }
+
+    public class ImportOptions : Contracts.EditableRowBase
+    {
+    }
+}
+
+namespace Export.Data
+{
+    /// <summary>Loads a preview of the import's rows (Export.Data's ImportJob.PreviewLoader and MetadataDataSet.Reporter;
+    /// App.Models' ImportJob as HistoryView).</summary>
+    public class ActivityReporter
+    {
+        public ActivityReporter(Pelvera.DocKIT.TaskBase project)
+        {
+        }
+    }
+
+    public class AttributeFlagsRow : Contracts.EditableRowBase
+    {
+    }
+
+    public class ChoiceProvider : Contracts.EditableRowBase
+    {
+    }
+
+    public class CustomPropertyAccessor : Contracts.EditableRowBase
+    {
+    }
+
+    public class SummaryPropertyAccessor : Contracts.EditableRowBase
+    {
+    }
+}

@@ -1,0 +1,52 @@
+// Classes of the program's own remote object model (hashed namespace) that the other version's importer (010:
+// DocumentImport's ImportTask, App.Importing's SyncRequest, BdcFields) names and the first commit does not hold.
+using System;
+
+namespace __n9571a7e38acef1757c493517
+{
+    /// <summary>The folder of a list that a folder request collects (its url, web and list).</summary>
+    public class DocumentSource
+    {
+    }
+
+    /// <summary>A column as the importer maps it.</summary>
+    public class ColumnMapping
+    {
+    }
+
+    /// <summary>A field of a list by its title (V5SPPZ) and name.</summary>
+    public class __n0767a9efde960dde83b429fe
+    {
+        public string V5SPPZ;
+        public string __ne4a280d20f0fb19bff4121a7;
+    }
+
+    /// <summary>A list's versioning settings (versioning, minor versions, content approval).</summary>
+    public class FieldSet
+    {
+    }
+
+    /// <summary>Thrown when a managed metadata term path can't be resolved.</summary>
+    public class InvalidTermPathException : Exception
+    {
+        public InvalidTermPathException()
+        {
+        }
+
+        public InvalidTermPathException(string message) : base(message)
+        {
+        }
+    }
+
+    /// <summary>A session with the term service that resolves managed metadata values.</summary>
+    public class ResolverSession
+    {
+        public class TermServiceClient
+        {
+            /// <summary>A term as the term service returns it.</summary>
+            public class TermRecord
+            {
+            }
+        }
+    }
+}
