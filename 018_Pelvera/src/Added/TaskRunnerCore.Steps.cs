@@ -1,7 +1,8 @@
 // Small steps and names of TaskRunnerCore that the main version's partial files call and that the first commit does not
 // hold (missing from it): the object type the item import sets on a new item (.29, .30, .31), the creation and update of a
 // role definition on the destination (.27, .29), the library settings save
-// under the name .54/.55 call it by (TaskRunnerCore.64's SaveLibrarySettings), the constants .10, .37 and .2 read, and
+// under the name .54/.55 call it by (TaskRunnerCore.64's SaveLibrarySettings), the constants .10, .37 and .2 read, the
+// culture date parser .33 reads a default date with, the workflow restriction types .49 sets, and
 // the bulk columns and folder condition that .60 and .58 write to the activity log and the qualified query.
 using Pelvera.SharePoint.Remoting;
 
@@ -95,6 +96,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public static System.DateTime ParseDateUsingCulture(string value, System.Globalization.CultureInfo culture)
             {
                 return System.DateTime.Parse(value, culture);
+            }
+        }
+
+        /// <summary>The object types .49 restricts a workflow definition to (CSOM's WorkflowDefinition.RestrictToType values).</summary>
+        internal static class WorkflowRestrictTypes
+        {
+            public static string SiteType()
+            {
+                return "Site";
+            }
+
+            public static string ListType()
+            {
+                return "List";
             }
         }
 
