@@ -27,6 +27,7 @@ namespace DocumentImport
 	using Microsoft.Win32;
 	using Pelvera.DocKIT;
 	using Resources;
+	using Messages = Resources.Messages;
 	
 	public partial class ImportTask : AssignerBase, IImportHandler, ExportContracts.IColumnWriter, IAssignmentProvider
 	{

@@ -337,3 +337,13 @@ namespace Pelvera.XPlica.Exporting.Model.SPStoreTypes.RemoteEndpointSettings { }
 namespace Pelvera.XPlica.Xml { }
 namespace Pelvera.Xplica.SharePoint.Audiences { }
 namespace Pelvera.Xplica.SharePoint.WorkflowManagement { }
+// Namespaces TaskRunnerCore.20 imports (portal controls, the engine's client and controls of another edition).
+namespace Pelvera.Net.SharePoint.Portal.Controls { }
+namespace Pelvera.XPlica.Exporting.Client { }
+namespace Pelvera.XPlica.Exporting.Controls { }
+// Namespaces the workflow and content-type partials import (.48 Pelvera.DMS.Contracts, .51 Pelvera.Utils and its unused
+// alias ServicesLogging = Pelvera.SharePoint.Remoting.Logging, .46 Pelvera.Windows.UI).
+namespace Pelvera.DMS.Contracts { }
+namespace Pelvera.Utils { }
+namespace Pelvera.SharePoint.Remoting.Logging { }
+namespace Pelvera.Windows.UI { }

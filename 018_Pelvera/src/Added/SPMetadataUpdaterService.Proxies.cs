@@ -81,6 +81,21 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         [SoapDocumentMethod(Ns + "CreateSiteColumn", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public string[] CreateSiteColumn(ColumnDetails[] fieldDetails) { return (string[])Invoke("CreateSiteColumn", new object[] { fieldDetails })[0]; }
 
+        // Creates content types on the service's web (TaskRunnerCore.46, through SPMetadataRemoteUpdater.ContentTypes.cs).
+        [SoapHeader("SPMetadataUpdaterHeaderValue")]
+        [SoapDocumentMethod(Ns + "CreateContentTypes", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public string[] CreateContentTypes(ContentTypeDetails[] details) { return (string[])Invoke("CreateContentTypes", new object[] { details })[0]; }
+
+        // Whether the list at that URL has its own permissions (TaskRunnerCore.26, through SPMetadataRemoteUpdater.Runner.cs).
+        [SoapHeader("SPServiceHeaderValue", Direction = SoapHeaderDirection.InOut)]
+        [SoapDocumentMethod(Ns + "HasUniqueRoleAssignments", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public bool HasUniqueRoleAssignments(string listUrl) { return (bool)Invoke("HasUniqueRoleAssignments", new object[] { listUrl })[0]; }
+
+        // An external-data record by its encoded identifier (TaskRunnerCore.19).
+        [SoapHeader("SPMetadataFetcherHeaderValue")]
+        [SoapDocumentMethod(Ns + "GetLobRecordByID", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public LobSystemDetails GetLobRecordByID(string url, Guid listGuid, string fieldName, string encodedIdentifier) { return (LobSystemDetails)Invoke("GetLobRecordByID", new object[] { url, listGuid, fieldName, encodedIdentifier })[0]; }
+
         [SoapHeader("SPMetadataUpdaterHeaderValue")]
         [SoapDocumentMethod(Ns + "UpdateListItemSystemMetadata", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public void UpdateListItemSystemMetadata(string itemUrl, SPMetadataUpdateDetails details) { Invoke("UpdateListItemSystemMetadata", new object[] { itemUrl, details }); }

@@ -48,7 +48,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private DataRow _metadataRuleRow;
         private int _index;
         private ExportResult _exportResult = ExportResult.TaskNotStarted;
-        private Dictionary<Guid, List<string>> _workflowInstances2013;
+        // Keyed by the destination item the 2013 workflow instances are started on (.10, .13, .14 add, .18 creates and starts them).
+        private Dictionary<SPListItem, List<string>> _workflowInstances2013;
         private List<WebPartManager> _webPartDetails = new List<WebPartManager>();
         private List<WebPartManager> _filePageWebparts = new List<WebPartManager>();
         private List<WebPartManager> _rootPageWebparts = new List<WebPartManager>();

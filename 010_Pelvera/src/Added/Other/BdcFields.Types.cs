@@ -7,7 +7,7 @@ using System.Net;
 namespace BdcFields
 {
     /// <summary>The version of the server's import service (major, minor, build major, build minor).</summary>
-    public class SourceDefinition
+    public partial class SourceDefinition
     {
         private readonly int versionMajor;
         private readonly int versionMinor;
@@ -60,10 +60,8 @@ namespace BdcFields
         }
     }
 
-    /// <summary>The library an item is found in (SharePointItem.Context).</summary>
-    public class LibraryLocator
-    {
-    }
+    // The site an item is found in (SharePointItem.Context, LibraryLocator) is SiteContext: SiteContext.OpenList hands
+    // itself to SharePointItem's constructor (alias in the project file).
 
     /// <summary>The folder details of an item (SharePointItem.FolderInfo).</summary>
     public class FolderData

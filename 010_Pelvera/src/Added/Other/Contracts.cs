@@ -68,6 +68,37 @@ namespace Contracts
         {
             checkAndCreateRow();
         }
+
+        /// <summary>An accessor a table keeps beside its row (CustomPropertySource's custom properties).</summary>
+        protected Export.Data.CustomPropertyAccessor KAtjC { get; set; }
+
+        /// <summary>Starts the table with one attribute column per (name, type) pair.</summary>
+        protected void CreateTable(string tableName, params object[] columns)
+        {
+            m_DataTable = new DataTable(tableName);
+            for (int i = 0; i + 1 < columns.Length; i += 2)
+            {
+                m_DataTable.Columns.Add(new DataColumn((string)columns[i], (System.Type)columns[i + 1], "", MappingType.Attribute));
+            }
+        }
+
+        /// <summary>The cell of the working row, or the default when there is no row or the cell is empty.</summary>
+        protected T ReadValue<T>(string column, T defaultValue)
+        {
+            if (!rowExists)
+            {
+                return defaultValue;
+            }
+            object value = m_DataRow[column];
+            return System.DBNull.Value.Equals(value) ? defaultValue : (T)value;
+        }
+
+        /// <summary>Writes the cell of the working row (created when missing); the default is kept as DBNull.</summary>
+        protected void WriteValue<T>(string column, T value, T defaultValue)
+        {
+            checkAndCreateRow();
+            m_DataRow[column] = Equals(value, defaultValue) ? (object)System.DBNull.Value : value;
+        }
     }
 
     /// <summary>
@@ -96,13 +127,13 @@ namespace Contracts
 
         public DataSet GetDataSet()
         {
-            return SettingsDataSet;
+            return Dataset;
         }
 
         /// <summary>The saved settings to read ("" for a task not saved yet).</summary>
         public string GetFilePath()
         {
-            return System.IO.File.Exists(DetailsFilePath) ? DetailsFilePath : "";
+            return System.IO.File.Exists(TaskSettingsFile) ? TaskSettingsFile : "";
         }
 
         public string GetProjectType()
@@ -120,6 +151,65 @@ namespace Contracts
         public void SetSave(bool value)
         {
             dirty = value;
+        }
+
+        // The same base under the names Export.Data's ImportJob reads it by.
+
+        /// <summary>The saved settings to read ("" for a task not saved yet).</summary>
+        public string GetLoading()
+        {
+            return GetFilePath();
+        }
+
+        /// <summary>Reads and saves the settings in the given folder instead of the tasks folder.</summary>
+        public void SetLoad(string settingsPath)
+        {
+            TaskSettingsPath = settingsPath;
+        }
+
+        /// <summary>Takes the task type and source task from the settings just read.</summary>
+        public void OrganizeLoad()
+        {
+            RetrieveTaskDetailsFromDataSet();
+        }
+
+        // The same two under the names MetadataDataSet calls them by.
+        public void SetFilePath(string settingsPath)
+        {
+            SetLoad(settingsPath);
+        }
+
+        public void RefreshState()
+        {
+            OrganizeLoad();
+        }
+
+        public string GetProcessType()
+        {
+            return TaskType;
+        }
+
+        public string GetTaskIdentification()
+        {
+            return TaskName;
+        }
+
+        /// <summary>The task's folder.</summary>
+        public string GetTaskDirectory()
+        {
+            return TaskSettingsFolderPath;
+        }
+
+        /// <summary>The task's list of items to import (written on Save, read back to count and cache the rows).</summary>
+        public string GetDataFilePath()
+        {
+            return TaskSettingsCSVFile;
+        }
+
+        /// <summary>True for a task created through the re-import feature, whose rows carry complete paths.</summary>
+        public bool IsReadCompletePath()
+        {
+            return CreatedThroughReimportFeature;
         }
     }
 

@@ -26,6 +26,55 @@ namespace ExportContracts
         {
         }
 
+        private bool saveRequested;
+
+        /// <summary>Writes the settings only when the task asked for it (pYnjl) since the last save.</summary>
+        public override bool Save()
+        {
+            if (!saveRequested)
+            {
+                return true;
+            }
+            saveRequested = false;
+            return base.Save();
+        }
+
+        /// <summary>Marks the settings to be written by the next Save.</summary>
+        protected void pYnjl(bool value)
+        {
+            saveRequested = value;
+        }
+
+        /// <summary>The saved settings to read ("" for a task not saved yet).</summary>
+        protected string PF7lmZ()
+        {
+            return System.IO.File.Exists(TaskSettingsFile) ? TaskSettingsFile : "";
+        }
+
+        /// <summary>Reads and saves the settings in the given folder instead of the tasks folder.</summary>
+        protected void bZ0Yj(string settingsPath)
+        {
+            TaskSettingsPath = settingsPath;
+        }
+
+        /// <summary>Takes the task type and source task from the settings just read.</summary>
+        protected void EAkKk()
+        {
+            RetrieveTaskDetailsFromDataSet();
+        }
+
+        /// <summary>The task's list of items to import (written on Save, read back into the row cache).</summary>
+        protected string oCBFgZ()
+        {
+            return TaskSettingsCSVFile;
+        }
+
+        /// <summary>True for a task created through the re-import feature, whose rows carry complete paths.</summary>
+        protected bool __nccce10372b1a008d6c86f717()
+        {
+            return CreatedThroughReimportFeature;
+        }
+
         /// <summary>The task's settings tables.</summary>
         protected DataSet GUYpNZ()
         {

@@ -10,15 +10,15 @@ namespace MetadataImport
         }
     }
 
-    public class DataTableSchema : Evaluation.RecordBase
+    public partial class DataTableSchema : Evaluation.RecordBase
     {
     }
 
-    public class ConnectionTableSchema : Evaluation.RecordBase
+    public partial class ConnectionTableSchema : Evaluation.RecordBase
     {
     }
 
-    public class ImportOptions : Evaluation.RecordBase
+    public partial class ImportOptions : Evaluation.RecordBase
     {
     }
 
@@ -26,7 +26,7 @@ namespace MetadataImport
     {
     }
 
-    public class DestinationTable : Evaluation.RecordBase
+    public partial class DestinationTable : Evaluation.RecordBase
     {
     }
 
@@ -78,7 +78,7 @@ namespace MetadataImport
 
 namespace a
 {
-    public class FileLocator : Contracts.EditableRowBase
+    public partial class FileLocator : Contracts.EditableRowBase
     {
     }
 
@@ -86,11 +86,11 @@ namespace a
     {
     }
 
-    public class ConnectionSettings : Contracts.EditableRowBase
+    public partial class ConnectionSettings : Contracts.EditableRowBase
     {
     }
 
-    public class ImportOptions : Contracts.EditableRowBase
+    public partial class ImportOptions : Contracts.EditableRowBase
     {
     }
 }
@@ -99,10 +99,11 @@ namespace Export.Data
 {
     /// <summary>Loads a preview of the import's rows (Export.Data's ImportJob.PreviewLoader and MetadataDataSet.Reporter;
     /// App.Models' ImportJob as HistoryView).</summary>
-    public class ActivityReporter
+    public partial class ActivityReporter
     {
         public ActivityReporter(Pelvera.DocKIT.TaskBase project)
         {
+            this.project = project;
         }
     }
 
@@ -110,11 +111,11 @@ namespace Export.Data
     {
     }
 
-    public class ChoiceProvider : Contracts.EditableRowBase
+    public partial class ChoiceProvider : Contracts.EditableRowBase
     {
     }
 
-    public class CustomPropertyAccessor : Contracts.EditableRowBase
+    public partial class CustomPropertyAccessor : Contracts.EditableRowBase
     {
     }
 

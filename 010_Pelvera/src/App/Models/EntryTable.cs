@@ -6,7 +6,7 @@ namespace App.Models
     /// <summary>
     /// Represents a DataTable which stores the file copied status.
     /// </summary>
-    public class EntryTable
+    public partial class EntryTable
     {
         System.Data.DataTable CopiedItems;
         /// <summary>

@@ -8,7 +8,7 @@ namespace App.Models
 	/// Same single-column attribute-mapped layout as FileNameTable, but with its own table and
 	/// column names.
 	/// </summary>
-	public class FileNameListTable
+	public partial class FileNameListTable
 	{
 		internal FileNameListTable()
 		{

@@ -9,7 +9,7 @@ namespace App.Models
 	/// Keeps file names in a single-column DataTable. The column is mapped as an attribute, so it
 	/// appears as an XML attribute when the table is serialised.
 	/// </summary>
-	public class FileNameTable
+	public partial class FileNameTable
 	{
 		internal FileNameTable()
 		{

@@ -47,7 +47,8 @@ namespace Pelvera.Dockit.Importing.Remoting {
     public enum Status{
         NotVerified=0,
         Exists=1,
-        NotFound=2
+        NotFound=2,
+        LicenseFeatureNotPurchased=3
     }
     #endregion
 

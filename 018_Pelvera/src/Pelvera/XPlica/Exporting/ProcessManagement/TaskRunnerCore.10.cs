@@ -145,7 +145,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						// The stream read path is used for files of 1 KB or less, for the Style
 						// Library, and for lists with base template 116. Larger files take the
 						// HTTP response path instead.
-						isversionEnabled = (!(_fileSize > 1) || (string.Equals(spDocumentFile.ParentList.ID, _sourceWeb.StyleLibraryID, StringComparison.InvariantCultureIgnoreCase)) || (spDocumentFile.ParentList.BaseTemplate == 116));
+						isversionEnabled = (!(_fileSize > 1) || (string.Equals(spDocumentFile.ParentList.ID.ToString(), _sourceWeb.StyleLibraryID, StringComparison.InvariantCultureIgnoreCase)) || (spDocumentFile.ParentList.BaseTemplate == 116));
 						this.UpdateRunnerUI(_actionName, _index, UIUpdateState.Migration);
 
 						checkoutRequired = spDocumentFile.IsCheckOutRequired;
@@ -245,7 +245,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						_fileContentType = spListItemFile.ContentType;
 						_fileApprovalStatus = spListItemFile.ApprovalStatus;
 						_fileApproverComments = spListItemFile.ApproverComments;
-						isversionEnabled = (!(_fileSize > 1) || (string.Equals(spListItemFile.ParentFile.ParentList.ID, _sourceWeb.StyleLibraryID, StringComparison.InvariantCultureIgnoreCase)) || (spListItemFile.ParentFile.ParentList.BaseTemplate == 116));
+						isversionEnabled = (!(_fileSize > 1) || (string.Equals(spListItemFile.ParentFile.ParentList.ID.ToString(), _sourceWeb.StyleLibraryID, StringComparison.InvariantCultureIgnoreCase)) || (spListItemFile.ParentFile.ParentList.BaseTemplate == 116));
 						this.UpdateRunnerUI(_actionName, _index, UIUpdateState.Migration);
 						try
 						{

@@ -29,7 +29,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     public partial class TaskRunnerCore : TaskRunnerBase, ITaskRunner
     {
-        private bool ChangeWorkflowWebPartFile(SP.List targetList, SP.Web sourceWeb, WorkflowDetails detail, string workflowTemplateName)
+        private bool ChangeWorkflowWebPartFile(IXPlicaList targetList, SPWeb sourceWeb, WorkflowDetails detail, string workflowTemplateName)
         {
             try
             {
@@ -60,7 +60,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // Online targets use the SaveBinary overload without the publish flag.
                         // Other targets pass _isFilePublishNeeded so the saved page can be
                         // published.
-                        if (targetList.Context.Credentials.SpVersion() == SPVersionFamily.SPO)
+                        if (targetList.ParentWeb.Context.Credentials.SpVersion() == SPVersionFamily.SPO)
                         {
                             destinationFile.SaveBinary(newContent, string.Empty, false, true);
                         }
@@ -95,7 +95,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return stream;
         }
 
-        private Stream OpenWorkflowFile(SP.File destinationFile, SP.List targetList)
+        private Stream OpenWorkflowFile(SPFile destinationFile, IXPlicaList targetList)
         {
             Stream destinationFileStream = null;
             try
@@ -104,7 +104,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // it is opened only if its size in KB is within the buffering limit, or if
                 // buffering is allowed. Otherwise the result is null and the caller logs and
                 // returns false.
-                if (targetList.Context.Credentials.SpVersion() >= SPVersionFamily.Sps2010)
+                if (targetList.ParentWeb.Context.Credentials.SpVersion() >= SPVersionFamily.Sps2010)
                 {
                     destinationFileStream = destinationFile.OpenBinaryStream();
                 }
@@ -123,7 +123,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return destinationFileStream;
         }
 
-        private void ChangeWorkflowXoml(WorkflowDetails wfDetail, SP.Web sourceWeb, SP.Web targetWeb, SP.List targetList, string workflowTemplateName, ref XmlDocument doc)
+        private void ChangeWorkflowXoml(WorkflowDetails wfDetail, SPWeb sourceWeb, SPWeb targetWeb, IXPlicaList targetList, string workflowTemplateName, ref XmlDocument doc)
         {
             try
             {
@@ -164,8 +164,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 if  (!string.IsNullOrEmpty(item.Value) && !item.Value.Contains(XPlicaConstants.More))
                                 {
                                     string listGuid = item.Value.Replace(XPlicaConstants.OpenBraces, "");
-                                    SP.List oListOrigInOriginalWeb = _sourceWeb.GetListById(listGuid);
-                                    SP.List oListOrigInNewWeb = _destinationWeb.GetListByName(oListOrigInOriginalWeb.GetTitle());
+                                    IXPlicaList oListOrigInOriginalWeb = _sourceWeb.GetListById(listGuid);
+                                    IXPlicaList oListOrigInNewWeb = _destinationWeb.GetListByName(oListOrigInOriginalWeb.GetTitle());
                                     if (oListOrigInNewWeb != null)
                                     {
                                         item.Value = XPlicaConstants.OpenBraces + oListOrigInNewWeb.Id.ToString().ToUpper() + XPlicaConstants.CloseBraces;
@@ -209,8 +209,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 if (!string.IsNullOrEmpty(attribute.Value) && !attribute.Value.Contains(XPlicaConstants.More))
                                 {
                                     string listGuid = attribute.Value.Replace(XPlicaConstants.OpenBraces, "");
-                                    SP.List listOrigInOriginalWeb = _sourceWeb.GetListById(listGuid);
-                                    SP.List listOrigInNewWeb = _destinationWeb.GetListByName(listOrigInOriginalWeb.GetTitle());
+                                    IXPlicaList listOrigInOriginalWeb = _sourceWeb.GetListById(listGuid);
+                                    IXPlicaList listOrigInNewWeb = _destinationWeb.GetListByName(listOrigInOriginalWeb.GetTitle());
                                     if (listOrigInNewWeb != null)
                                     {
                                         attribute.Value = XPlicaConstants.OpenBraces + listOrigInNewWeb.Id.ToString().ToUpper() + XPlicaConstants.CloseBraces;
@@ -249,8 +249,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 if (!string.IsNullOrEmpty(attribute.Value) && !attribute.Value.Contains(XPlicaConstants.More))
                                 {
                                     string listGuid = attribute.Value.Replace(XPlicaConstants.OpenBraces, "");
-                                    SP.List listOrigInOriginalWeb = _sourceWeb.GetListById(listGuid);
-                                    SP.List listOrigInNewWeb = _destinationWeb.GetListByName(listOrigInOriginalWeb.GetTitle());
+                                    IXPlicaList listOrigInOriginalWeb = _sourceWeb.GetListById(listGuid);
+                                    IXPlicaList listOrigInNewWeb = _destinationWeb.GetListByName(listOrigInOriginalWeb.GetTitle());
                                     if (listOrigInNewWeb != null)
                                     {
                                         attribute.Value = XPlicaConstants.OpenBraces + listOrigInNewWeb.Id.ToString().ToUpper() + XPlicaConstants.CloseBraces;
@@ -378,8 +378,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 string listGuid = m1.Value.Replace(XPlicaConstants.ListIdOpenBraces, "").TrimEnd(new[] { '}', '"' });
                                 if (!string.IsNullOrEmpty(listGuid))
                                 {
-                                    SP.List sourceList1 = this._sourceWeb.GetListById(listGuid);
-                                    SP.List destinationList1 = this._destinationWeb.GetListByName(sourceList1.GetTitle());
+                                    IXPlicaList sourceList1 = this._sourceWeb.GetListById(listGuid);
+                                    IXPlicaList destinationList1 = this._destinationWeb.GetListByName(sourceList1.GetTitle());
 
                                     if (destinationList1 != null)
                                     {
@@ -429,10 +429,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return conten;
         }
         #region Drop off
-        private SP.File GetDestinationFileWithPrependText(SP.File destinationFile, SP.Folder destinationFolder)
+        private SPFile GetDestinationFileWithPrependText(SPFile destinationFile, SPFolder destinationFolder)
         {
-            string destiFileName = destinationFile.Name();
-            SP.File file = destinationFile;
+            string destiFileName = destinationFile.Name;
+            SPFile file = destinationFile;
             string extension = null;
 
             try
@@ -460,14 +460,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                         destiFileName = destiFileName.Trim() + extension;
 
-                        file = this._destinationList.GetFile(destiFileName, destinationFolder.Url() + XPlicaConstants.Slash + destiFileName, true);
+                        file = this._destinationList.GetFile(destiFileName, destinationFolder.Url + XPlicaConstants.Slash + destiFileName, true);
                         // Reaching the break means the returned file does not exist yet. If the
                         // loop ends without a break, the last existing file is returned.
-                        if (file.Exists())
+                        if (file.Exists)
                         {
                             rowCount = rowCount + 1;//alternate file name 
                         }
-                        else if (!file.Exists())
+                        else if (!file.Exists)
                         {
                             break;
                         }
@@ -487,12 +487,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         destiFileName = string.Format(CultureInfo.CurrentCulture, "{0}{1}{2}", this._taskSettings.FileOptions.PrependText, destiFileName, this._taskSettings.FileOptions.AppendText);
                         destiFileName += extension;
 
-                        file = this._destinationList.GetFile(destiFileName, destinationFolder.Url() + XPlicaConstants.Slash + destiFileName, true);
-                        if (file.Exists())
+                        file = this._destinationList.GetFile(destiFileName, destinationFolder.Url + XPlicaConstants.Slash + destiFileName, true);
+                        if (file.Exists)
                         {
                             rowCount = rowCount + 1;//alternate file name 
                         }
-                        else if (!file.Exists())
+                        else if (!file.Exists)
                         {
                             break;
                         }
@@ -510,10 +510,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return file;
         }
 
-        private string GetDestinationFileWithPrependText(string fileName, SP.Folder destinationFolder)
+        private string GetDestinationFileWithPrependText(string fileName, SPFolder destinationFolder)
         {
             string destiFileName = fileName;
-            SP.File file = null;
+            SPFile file = null;
             try
             {
                 if (this._taskSettings.FileOptions.PrependText.Contains(XPlicaConstants.DateTimeVariable) || this._taskSettings.FileOptions.AppendText.Contains(XPlicaConstants.DateTimeVariable))
@@ -528,12 +528,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         destiFileName = string.Format(CultureInfo.CurrentCulture, "{0}{1}{2}", this._taskSettings.FileOptions.PrependText.Replace(XPlicaConstants.DateTimeVariable, i.ToString()), destiFileName.Substring(0, destiFileName.LastIndexOf('.')), this._taskSettings.FileOptions.AppendText.Replace(XPlicaConstants.DateTimeVariable, i.ToString()));
                         destiFileName += extension;
 
-                        file = this._destinationList.GetFile(destiFileName, destinationFolder.Url() + XPlicaConstants.Slash + destiFileName, true);
-                        if (file.Exists())
+                        file = this._destinationList.GetFile(destiFileName, destinationFolder.Url + XPlicaConstants.Slash + destiFileName, true);
+                        if (file.Exists)
                         {
                             rowCount = rowCount + 1;//alternate file name 
                         }
-                        else if (!file.Exists())
+                        else if (!file.Exists)
                         {
                             break;
                         }
@@ -549,12 +549,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         destiFileName = string.Format(CultureInfo.CurrentCulture, "{0}{1}{2}", this._taskSettings.FileOptions.PrependText, destiFileName.Substring(0, destiFileName.LastIndexOf('.')), this._taskSettings.FileOptions.AppendText);
                         destiFileName += extension;
 
-                        file = this._destinationList.GetFile(destiFileName, destinationFolder.Url() + XPlicaConstants.Slash + destiFileName, true);
-                        if (file.Exists())
+                        file = this._destinationList.GetFile(destiFileName, destinationFolder.Url + XPlicaConstants.Slash + destiFileName, true);
+                        if (file.Exists)
                         {
                             rowCount = rowCount + 1;//alternate file name 
                         }
-                        else if (!file.Exists())
+                        else if (!file.Exists)
                         {
                             break;
                         }
@@ -569,20 +569,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             // Returns the name of the last file looked up, which is the first free name when the
             // loop broke.
-            return file.Name();
+            return file.Name;
         }
 
         private bool IsFileAlreadyExists(string fileName, string folderUrl)
         {
             bool isExists = false;
-            Microsoft.SharePoint.Client.File destinationFile = null;
+            SPFile destinationFile = null;
 
             try
             {
                 // The same relative URL form, folder + Slash + name, is used by the renaming
                 // loops, so both checks resolve to the same file.
                 destinationFile = this._destinationList.GetFile(fileName, folderUrl + XPlicaConstants.Slash + fileName, true);
-                isExists = destinationFile.Exists();
+                isExists = destinationFile.Exists;
                 // On exception the method returns false, so a failed lookup is treated as the file
                 // not existing.
                 return isExists;

@@ -178,14 +178,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 && sourceFolder.ListObject.ParentWeb.WebApplication.VersionFamily == SPVersionFamily.SharePoint2013
                                 && destinationSPFolder.ListObject.ParentWeb.WebApplication.VersionFamily == SPVersionFamily.SharePoint2013
                                 && _workflowInstances2013 != null
-                                && !_workflowInstances2013.ContainsKey(destinationSPFolder.ParentPath))
+                                && !_workflowInstances2013.ContainsKey(destinationSPFolder.ParentPath.AssociatedItem))
                             {
                                 // Only non-empty results are stored, so an item with no 2013
                                 // workflows never gets a map entry.
                                 List<string> _workflows = GetWorkflowInstances2013(sourceFolder.ParentPath);
                                 if (_workflows.Count > 0)
                                 {
-                                    _workflowInstances2013.Add(destinationSPFolder.ParentPath, _workflows);
+                                    _workflowInstances2013.Add(destinationSPFolder.ParentPath.AssociatedItem, _workflows);
                                 }
                             }
                         }

@@ -52,7 +52,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // Batch mode is switched on only for version families above Online. It is
                         // switched off again only in the success branch of the finally block, so a
                         // failed save leaves it on.
-                        if (targetItem.Context().Version().GetVersionFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.SPVersionFamily_Online)
+                        if (targetItem.Context().Version.GetVersionFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.SPVersionFamily_Online)
                         {
                             targetItem.Context().RequestManager.SetBatchMode(true);
                             isBatchupdateEnabled = true;
@@ -98,7 +98,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // before the update through _x64updater. Discussion boards, link lists and
                         // items that hold a BDC field are the only cases that go through that
                         // updater.
-                        if (IsRomWSAccessible && _destinationList.Context().Version().GetVersionFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPVersionFamily_Online)
+                        if (IsRomWSAccessible && _destinationList.Context().Version.GetVersionFamily() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPVersionFamily_Online)
                         {
                             targetItem.RemoveFieldValue(XPlicaListManagement15.br.md());
                             if (targetItem != null && (_destinationList.BaseTemplate == (int)ListTemplateType.DiscussionBoard || _destinationList.BaseTemplate == (int)ListTemplateType.Links))

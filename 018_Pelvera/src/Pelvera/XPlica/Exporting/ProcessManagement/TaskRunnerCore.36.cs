@@ -35,7 +35,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             // created date is still processed. The modified date further down has no such
             // exception.
             serviceStatusErrorDate = CheckServiceStatusForSystemDate(true, true);
-            if (serviceStatusErrorDate == "" || _destinationList.Version() > 1)
+            if (serviceStatusErrorDate == "" || (int)_destinationList.SharepointSiteVersion > 1)
             {
                 // When ImportFileCreatedDate is not true, nothing below runs. _fileTimeCreated and
                 // the error fields then keep whatever values they held before this call.
@@ -103,7 +103,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // Only destination lists with Version() above 1 get UTC
                                     // conversion. ToUniversalTime treats an Unspecified kind as
                                     // local time, so the result shifts by the machine's offset.
-                                    if (_destinationList.Version() > 1)
+                                    if ((int)_destinationList.SharepointSiteVersion > 1)
                                     {
                                         _fileTimeCreated = _fileTimeCreated.ToUniversalTime();
                                     }
@@ -148,7 +148,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                 _fileTimeCreated = DateTime.ParseExact(errorForCreatedDate, dateFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
                                             }
 
-                                            if (_destinationList.Version() > 1)
+                                            if ((int)_destinationList.SharepointSiteVersion > 1)
                                             {
                                                 _fileTimeCreated = _fileTimeCreated.ToUniversalTime();
                                             }
@@ -197,7 +197,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         // current culture, then UTC conversion for lists whose
                                         // Version() is above 1.
                                         _fileTimeCreated = DateTime.Parse(_columnMappingSettings.MetadataSettings.AlternateFileCreatedDate, System.Globalization.CultureInfo.CurrentCulture);
-                                        if (_destinationList.Version() > 1)
+                                        if ((int)_destinationList.SharepointSiteVersion > 1)
                                         {
                                             _fileTimeCreated = _fileTimeCreated.ToUniversalTime();
                                         }
@@ -307,7 +307,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // follows only for destination lists whose Version() is above
                                     // 1.
                                     _fileTimeLastModified = DateTime.Parse(errorForModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
-                                    if (_destinationList.Version() > 1)
+                                    if ((int)_destinationList.SharepointSiteVersion > 1)
                                     {
                                         _fileTimeLastModified = _fileTimeLastModified.ToUniversalTime();
                                     }
@@ -343,7 +343,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                 _fileTimeLastModified = DateTime.ParseExact(errorForModifiedDate, dateFormat.Trim(), System.Globalization.CultureInfo.InvariantCulture);
                                             }
 
-                                            if (_destinationList.Version() > 1)
+                                            if ((int)_destinationList.SharepointSiteVersion > 1)
                                             {
                                                 _fileTimeLastModified = _fileTimeLastModified.ToUniversalTime();
                                             }
@@ -382,7 +382,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             try
                             {
                                 _fileTimeLastModified = DateTime.Parse(_columnMappingSettings.MetadataSettings.AlternateFileModifiedDate, System.Globalization.CultureInfo.CurrentCulture);
-                                if (_destinationList.Version() > 1)
+                                if ((int)_destinationList.SharepointSiteVersion > 1)
                                 {
                                     _fileTimeLastModified = _fileTimeLastModified.ToUniversalTime();
                                 }

@@ -122,7 +122,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
               }
               break;
             case SPVersionFamily.SP2013:
-            case SPVersionFamily.SPO2013:
+            case SPVersionFamily.SPOnline2013:
               // With an empty chain nothing is created or tracked. The finish log then reports
               // whatever _actionSourceItemName already held.
               if (contentTypeCollection.Count > 0)
@@ -274,7 +274,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
               }
               break;
             case SPVersionFamily.SP2013:
-            case SPVersionFamily.SPO2013:
+            case SPVersionFamily.SPOnline2013:
               // An empty chain creates nothing and tracks no action.
               if (contentTypeCollection.Count > 0)
               {
@@ -346,11 +346,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
       // The folder choice is evaluated first, and the file choice below may overwrite it. When
       // both options resolve to a type, the file type is the one attached.
-      if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.Custom)
+      if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.MapToExisting)
       {
         itemContentType = _sourceList.GetContentTypeByName(_columnMappingSettings.MetadataSettings.FolderContentType); // Custom Content type
       }
-      else if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.Default && _sourceList.VersionFamily() >= SPVersionFamily.SP2010 && contentType.RawScopeWebURL.StartsWith(SPDMS_XPlicaListManagement15.i._CONTENTTYPEFOLDER))
+      else if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.FromSource && _sourceList.VersionFamily() >= SPVersionFamily.SP2010 && contentType.RawScopeWebURL.StartsWith(SPDMS_XPlicaListManagement15.i._CONTENTTYPEFOLDER))
       {
         itemContentType = contentType; // Source Content type
         ErrorLog.ActiveErrorLogWriter.WriteToLog(SPDMS_XPlicaListManagement15.i._DELIMITERHASHTAG, SPDMS_XPlicaListManagement15.i._CONTENDTYPEAVAILABLE, itemContentType.RawScopeWebURL, itemContentType.Name, itemContentType.RawGroup, itemContentType.RawId, itemContentType.RawDescription);
@@ -358,11 +358,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
       // A Custom option looks the type up by name on the source list. If no such type exists, the
       // result may be null, and nothing is created.
-      if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.Custom)
+      if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.MapToExisting)
       {
         itemContentType = _sourceList.GetContentTypeByName(_columnMappingSettings.MetadataSettings.FileContentType); // Custom Content type
       }
-      else if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.Default && _sourceList.VersionFamily() >= SPVersionFamily.SP2010 && !contentType.RawScopeWebURL.StartsWith(SPDMS_XPlicaListManagement15.i._CONTENTTYPEFOLDER))
+      else if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.FromSource && _sourceList.VersionFamily() >= SPVersionFamily.SP2010 && !contentType.RawScopeWebURL.StartsWith(SPDMS_XPlicaListManagement15.i._CONTENTTYPEFOLDER))
       {
         itemContentType = contentType; // Source Content type
       }

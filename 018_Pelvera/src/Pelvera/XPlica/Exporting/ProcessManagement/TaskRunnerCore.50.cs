@@ -182,7 +182,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		/// Returns the subscription names of workflows that are pending or running on the given
 		/// source item. Any failure is logged, and the names collected so far are returned.
 		/// </summary>
-		public List<string> GetWorkflowInstances2013(Pelvera.DMS.ListItem sourceItem)
+		public List<string> GetWorkflowInstances2013(SPListItem sourceItem)
 		{
 			// An empty list is returned when the service is not connected or nothing is running.
 			// This method never returns null.
@@ -251,7 +251,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		/// Starts each named workflow on the copied item in the destination list. Failures are
 		/// logged and never thrown.
 		/// </summary>
-		public void StartWorkflow2013(Pelvera.DMS.ListItem destinationItem,
+		public void StartWorkflow2013(SPListItem destinationItem,
 		                              List<string> workflows)
 		{
 			try

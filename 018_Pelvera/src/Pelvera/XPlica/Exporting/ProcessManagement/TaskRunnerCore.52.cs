@@ -9,9 +9,10 @@ using Pelvera.DMS;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.SharePoint.Remoting.SharePointObjects;
 using Pelvera.SharePoint.Remoting.SharePointObjects.MemberShip;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
-using Web = Pelvera.SharePoint.Remoting.SharePointObjects.Web;
+using Web = Pelvera.SharePoint.Remoting.SPWeb;
+using TermSetInformation = Pelvera.SharePoint.Remoting.TaxonomyDetails;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

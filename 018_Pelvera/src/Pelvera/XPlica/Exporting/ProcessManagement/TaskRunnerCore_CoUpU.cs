@@ -11,10 +11,10 @@ using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 using ResourceStrings = Pelvera.XPlica.Exporting.XPlicaListManagement15.br;
 using SPContentApprovalStatusType = Pelvera.XPlica.Exporting.XPlicaListManagement12.SPContentApprovalStatusType;
-using folder = __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
-using file = __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a;
-using listItem = __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;
-using contentType = __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2;
+using folder = Pelvera.SharePoint.Remoting.SPFolder;
+using @file = Pelvera.SharePoint.Remoting.SPFile;
+using listItem = Pelvera.SharePoint.Remoting.SPListItem;
+using contentType = Pelvera.SharePoint.Remoting.SPContentType;
 using Pelvera.XPlica.Exporting.SOM;
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

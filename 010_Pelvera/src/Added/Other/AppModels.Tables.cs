@@ -1,0 +1,54 @@
+// App.Models' tables under the names its ImportJob calls them by (missing from the first commit): the live table as
+// w2WR9Z (as the child tables in ImportModels.cs), and the field mappings (SourceSettings.FieldMappings, an EntryTable
+// whose four columns are the option text, source column, destination key and default value) through its own
+// AddEntry, FindEntry, ClearEntries and GetEntries.
+using System.Data;
+
+namespace App.Models
+{
+    public partial class EntryTable
+    {
+        public DataTable w2WR9Z
+        {
+            get { return Table; }
+        }
+
+        /// <summary>Adds a mapping row: option text, source column, destination key, default value.</summary>
+        public void fg(string optionText, string sourceColumn, string destinationKey, string defaultValue)
+        {
+            AddEntry(optionText, sourceColumn, destinationKey, defaultValue);
+        }
+
+        /// <summary>The row of a destination key, or null.</summary>
+        public DataRow ZRm4lZ(string destinationKey)
+        {
+            return FindEntry(destinationKey);
+        }
+
+        public void fh()
+        {
+            ClearEntries();
+        }
+
+        public DataRowCollection fj()
+        {
+            return GetEntries();
+        }
+    }
+
+    public partial class FileNameTable
+    {
+        public DataTable w2WR9Z
+        {
+            get { return Table; }
+        }
+    }
+
+    public partial class FileNameListTable
+    {
+        public DataTable w2WR9Z
+        {
+            get { return Table; }
+        }
+    }
+}

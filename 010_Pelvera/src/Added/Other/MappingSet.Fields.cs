@@ -1,0 +1,51 @@
+// The other half of App.Importing's MappingSet (missing from the first commit): the fields its constructor fills and
+// its properties return (the library, its fields by source column, by mapping type, mapped, unmapped and system ones),
+// and the two pairs its column and mapping queries select.
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.Data;
+using Export.Data;
+using Pelvera.DocKIT.Controls;
+
+namespace App.Importing
+{
+    public partial class MappingSet
+    {
+        private FileIdentity fo4tZ;
+        private ColumnMappingSettings aet;
+        private Dictionary<CacheKey, string> aes;
+        private Dictionary<DataColumn, CacheKey> aeo;
+        private Dictionary<MappingColumns, CacheKey> aek, aem, ael, jwPwW, aen, mflXy;
+        private List<CacheKey> aeg, SG0O7, dIif0;
+        private Dictionary<string, CacheKey> aep, aer;
+        private Dictionary<CacheKey, StringCollection> aeq;
+        private Dictionary<CacheKey, CacheKey> irKOQZ;
+        private CacheKey aee, sdTYiZ, aef;
+    }
+
+    /// <summary>A source column and the library field it matches.</summary>
+    public class ColumnPair<TColumn, TField>
+    {
+        public readonly TColumn column;
+        public readonly TField @field;
+
+        public ColumnPair(TColumn column, TField field)
+        {
+            this.column = column;
+            this.@field = field;
+        }
+    }
+
+    /// <summary>A user mapping and the library field it targets.</summary>
+    public class MappingPair<TMapping, TField>
+    {
+        public readonly TMapping mapping;
+        public readonly TField @field;
+
+        public MappingPair(TMapping mapping, TField field)
+        {
+            this.mapping = mapping;
+            this.@field = field;
+        }
+    }
+}

@@ -1,0 +1,77 @@
+// More of the run's list (IXPlicaList: RemoteObjectModel's list over 032's SPList) under the names the main version's
+// TaskRunnerCore partials read it by: missing from the first commit. Each member hands on to the 032 list it wraps, its
+// web or its connection. Callers: TaskRunnerCore.4 (IsMigratableListType), .15 (DataView, MigrateLinkFiles), .16
+// (SPListSchema), .18 (SetRequestCompleteDelegation), .25 (GetSPPlatformInformation, GetItemId), .32 (RootFolderType,
+// IsMOSSSharePointVersion), .36 (IsRoot), .61 (OnPremsiseLists).
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Xml;
+using Pelvera.SharePoint.Remoting;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+
+namespace Pelvera.XPlica.Exporting
+{
+    internal static class IXPlicaListRunnerMembers
+    {
+        extension(IXPlicaList list)
+        {
+            /// <summary>
+            /// The list's document format class for .32's form and library updates: a form library (template 115), a
+            /// document library (base type 1) or a plain list.
+            /// </summary>
+            public XPlicaListManagement15.FolderType RootFolderType
+                => list.List.ServerTemplate == 115 ? XPlicaListManagement15.FolderType.XMLFormLibrary
+                    : (list.List.BaseType == 1 ? XPlicaListManagement15.FolderType.DocLib : XPlicaListManagement15.FolderType.List);
+
+            /// <summary>True when the list's server is an on-premises one (the checkout path of .32).</summary>
+            public bool IsMOSSSharePointVersion => list.List.RequestManager.SharepointType == SharePointType.SharePointOnPremise;
+
+            /// <summary>The list's field schema, as the CAML query of the item rules is built against it (CAMLSettings.GetCAMLProperties).</summary>
+            public IEnumerable<SPField> DataView => list.List.Fields.Cast<SPField>();
+            public IEnumerable<SPField> SPListSchema => list.List.Fields.Cast<SPField>();
+
+            /// <summary>The list's field definitions (032's list XML) that .61 picks the on-premises export query by.</summary>
+            public XmlElement OnPremsiseLists => list.List.fieldsXml;
+        }
+
+        /// <summary>
+        /// The marker .25 strips from a view's URL before it puts the connection's base URL in front: on-premises
+        /// servers give views by absolute URL, so the marker is the connection's base URL; online lists answer the
+        /// online platform name (their view URLs are server-relative already).
+        /// </summary>
+        public static string GetSPPlatformInformation(this IXPlicaList list)
+            => list.List.RequestManager.SharepointType == SharePointType.SharePointOnline
+                ? ProcessManagement.ResourceHelper.SharepointON
+                : list.List.RequestManager.GetBaseURL();
+
+        /// <summary>The id the view log rows give as the source item: the list's own id (as .18 and .56 log lists).</summary>
+        public static Guid GetItemId(this IXPlicaList list) => list.List.ID;
+
+        /// <summary>
+        /// Whether the list takes document versions by itself (.4: otherwise the remark tells the user to enable
+        /// versioning in the destination list's settings).
+        /// </summary>
+        public static bool IsMigratableListType(this IXPlicaList list) => list.List.EnableVersioning;
+
+        /// <summary>Whether the list is in its site collection's top web (.36 sets survey users only there).</summary>
+        public static bool IsRoot(this IXPlicaList list) => list.IsInRootWeb();
+
+        /// <summary>Hands each content type of the list to the handler, which creates and associates those the target lacks (.18).</summary>
+        public static void SetRequestCompleteDelegation(this IXPlicaList list, ProcessManagement.IContentTypeRequestHandler handler)
+        {
+            foreach (SPContentType contentType in list.List.ContentTypes)
+            {
+                handler.OnCreateUnavailable(contentType);
+            }
+        }
+
+        /// <summary>Adds a page or link file of the source web to the root folder of this list (.15), from its content stream.</summary>
+        public static string MigrateLinkFiles(this IXPlicaList list, IXPlicaList sourceList, string fileName, Stream content)
+        {
+            SPFile file = list.List.GetFastFile(fileName, list.List.ServerRelativeUrl.TrimEnd('/') + "/" + fileName);
+            return file.CreateFile(content);
+        }
+    }
+}

@@ -1,0 +1,49 @@
+// Where the engine's TaskRunnerCore partials hand one model's object where the other's is taken (032's field and list
+// against RemoteObjectModel's field and list, a list id as text where the web takes a Guid): overloads that take the
+// caller's model and hand on to the existing member. Missing from the first commit. Callers: .12 (GetListById with the
+// id that workflow XML holds as text), .37, .38 (the list cache's system field table read into 032's SPField), .30 (an
+// item's field set by its internal name, as TaskRunnerCore.SPBuiltInFieldId names it), .11 (a workflow file of the list
+// fetched by name and URL), .61 (the folders and items a client-object-model server hands as field values), .17, .18,
+// .44, .47, .54 (the client library's web of the same site).
+using System;
+using System.Collections.Generic;
+using Pelvera.SharePoint.Remoting;
+using Csom = Microsoft.SharePoint.Client;
+using CachedField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    internal static class ModelJoins
+    {
+        /// <summary>The web's list by its id as text (the form workflow XML holds it in, braces aside).</summary>
+        public static IXPlicaList GetListById(this SPWeb web, string id) => web.GetListById(new Guid(id.Trim('{', '}')));
+
+        /// <summary>The same site's web as the client library reaches it through the web's own connection (not loaded).</summary>
+        public static Csom.Web ToClientWeb(this SPWeb web)
+            => web != null && web.RequestManager != null ? web.RequestManager.CreateClientContext(web.Url).Web : null;
+
+        /// <summary>Sets the value of the item's field with that internal name.</summary>
+        public static string SetFieldValueWithoutAttach(this SPListItem item, string internalName, string value) => item.SetMetadataValue(internalName, value);
+
+        /// <summary>The list's file of that name at that URL (the form the workflow files are fetched in: as GetFile).</summary>
+        public static SPFile UploadFile(this IXPlicaList list, string fileName, string serverRelativeUrl, bool isNew) => list.GetFile(fileName, serverRelativeUrl, isNew);
+
+        /// <summary>The list's folder at that URL, from the field values (as text and as values) the server handed.</summary>
+        public static SPFolder CreateNewFolderItem(this IXPlicaList list, string itemId, string folderUrl, Dictionary<string, string> fieldValuesText, Dictionary<string, object> fieldValues)
+            => list.List.GetFastFolder(LastSegment(folderUrl), folderUrl, fieldValuesText, fieldValues);
+
+        /// <summary>The list's item at that URL with that id, from the field values the server handed.</summary>
+        public static SPListItem CreateNewListItem(this IXPlicaList list, string itemId, string itemUrl, Dictionary<string, string> fieldValuesText, Dictionary<string, object> fieldValues, int id)
+            => list.List.GetFastItem(LastSegment(itemUrl), itemUrl, fieldValuesText, fieldValues, id);
+
+        private static string LastSegment(string url) => url == null ? string.Empty : url.Substring(url.TrimEnd('/').LastIndexOf('/') + 1);
+
+        /// <summary>A field of the list cache's tables (RemoteObjectModel's field) read as the 032 field it wraps.</summary>
+        public static bool TryGetValue(this Dictionary<string, CachedField> fields, string key, out SPField field)
+        {
+            bool found = fields.TryGetValue(key, out CachedField remoteField);
+            field = remoteField;
+            return found;
+        }
+    }
+}

@@ -1,0 +1,158 @@
+// More of the program's web, version and connection model (part 032's SPWeb, SPList, SPVersionFamily, HttpRequestManager)
+// and of the client library's credentials, under the names the main version's TaskRunnerCore partials read them by:
+// missing from the first commit. Each member hands on to what 032's classes (or the client library stand-in) already do.
+// Callers: TaskRunnerCore.cs (GetWebManager, GetWebById), .3 (GetLibraryRootFolderName), .4 (SourceWeb,
+// SourceSiteCollection, SourceSite, Version), .12 (SpVersion), .16 (implicitMajorVersion), .37 (GetUserProperties),
+// .44 (CreateSPOSubSite), .54 (GetTargetAdminURL), .56 (GetObjectResolver).
+using System;
+using System.Collections.Generic;
+using System.Net;
+using Pelvera.SharePoint.Remoting;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+using Microsoft.Online.SharePoint.TenantAdministration;
+using Csom = Microsoft.SharePoint.Client;
+
+namespace Pelvera.XPlica.Exporting
+{
+    internal static class SPWebRunnerMembers
+    {
+        extension(SPWeb web)
+        {
+            /// <summary>The site collection the web belongs to (its top web).</summary>
+            public SPWeb SourceSiteCollection => web.TopRoot ?? web;
+            /// <summary>The web itself, as the site whose version .4 reads (SourceSiteCollection.SourceSite.SPVersion).</summary>
+            public SPWeb SourceSite => web;
+        }
+
+        extension(SPList list)
+        {
+            /// <summary>The list's web (.4 reads the source site's version through it).</summary>
+            public SPWeb SourceWeb => list.ParentWeb;
+        }
+
+        extension(SPVersionFamily family)
+        {
+            /// <summary>The family itself, as .4 compares SPVersion.Version with a family.</summary>
+            public SPVersionFamily Version => family;
+            /// <summary>The server's major version number of the family (2003: 11, 2007: 12, 2010: 14, 2013: 15, online: 16).</summary>
+            public int implicitMajorVersion => MajorVersionOf(family);
+        }
+
+        private static int MajorVersionOf(SPVersionFamily family)
+        {
+            switch (family)
+            {
+                case SPVersionFamily.SharePoint2003: return 11;
+                case SPVersionFamily.SharePoint2007: return 12;
+                case SPVersionFamily.SharePoint2010:
+                case SPVersionFamily.SP2010ODB: return 14;
+                case SPVersionFamily.SharePoint2013: return 15;
+                case SPVersionFamily.SharePointOnline: return 16;
+                default: return 0;
+            }
+        }
+
+        /// <summary>
+        /// The server family a client context's credentials sign in to: online credentials reach the online service; any
+        /// other credentials reach an on-premises server with the client object model, that is 2010 or later.
+        /// </summary>
+        public static SPVersionFamily SpVersion(this ICredentials credentials)
+            => credentials is Csom.SharePointOnlineCredentials ? SPVersionFamily.SharePointOnline : SPVersionFamily.SharePoint2010;
+
+        /// <summary>
+        /// The user's account (login) name, e-mail, display name and id on the web, found by name or id, keyed as the
+        /// runner reads them (.37); null when the web knows no such user.
+        /// </summary>
+        public static Dictionary<string, string> GetUserProperties(this SPWeb web, string value, UserIDQueryType queryType, bool reload)
+        {
+            string loginName = string.Empty;
+            string id = web.QueryUserID(value, queryType, ref loginName);
+            if (string.IsNullOrEmpty(id))
+                return null;
+            string email = string.Empty;
+            string login = string.Empty;
+            web.QueryUserInformation(id, ref login, ref email);
+            if (string.IsNullOrEmpty(login))
+                login = string.IsNullOrEmpty(loginName) ? value : loginName;
+            string displayName = web.QueryUserDisplayName(login, UserNameQueryType.DisplayName);
+            return new Dictionary<string, string>
+            {
+                { ProcessManagement.TaskRunnerCore.UserPropertyAccountName, login },
+                { ProcessManagement.TaskRunnerCore.UserPropertyUserName, email ?? string.Empty },
+                { ProcessManagement.TaskRunnerCore.UserPropertyDisplayName, string.IsNullOrEmpty(displayName) ? login : displayName },
+                { ProcessManagement.TaskRunnerCore.UserPropertyId, id }
+            };
+        }
+
+        /// <summary>
+        /// The root folder name of the web's list or library that holds the web-relative path (.3: "Lists/T/AllItems.aspx"
+        /// gives T); empty when no list of the web holds it.
+        /// </summary>
+        public static string GetLibraryRootFolderName(this SPWeb web, string webRelativePath)
+        {
+            string webPath = (web.ServerRelativeUrl ?? string.Empty).TrimEnd('/');
+            string path = "/" + (webRelativePath ?? string.Empty).TrimStart('/');
+            foreach (SPList list in web.Lists)
+            {
+                string listPath = (list.ServerRelativeUrl ?? string.Empty).TrimEnd('/');
+                if (listPath.StartsWith(webPath, StringComparison.OrdinalIgnoreCase))
+                    listPath = listPath.Substring(webPath.Length);
+                if (listPath.Length > 0 && (path.Equals(listPath, StringComparison.OrdinalIgnoreCase) || path.StartsWith(listPath + "/", StringComparison.OrdinalIgnoreCase)))
+                    return listPath.Substring(listPath.LastIndexOf('/') + 1);
+            }
+            return string.Empty;
+        }
+
+        /// <summary>
+        /// The tenant administration URL of the web's server (.54 opens the workflow context there): an online host
+        /// "name.sharepoint.com" has it at "name-admin.sharepoint.com"; any other server administers at its own base URL.
+        /// </summary>
+        public static string GetTargetAdminURL(this SPWeb web)
+        {
+            Uri uri = new Uri(web.Url);
+            int dot = uri.Host.IndexOf('.');
+            if (dot > 0 && uri.Host.IndexOf(".sharepoint.", StringComparison.OrdinalIgnoreCase) == dot && !uri.Host.Substring(0, dot).EndsWith("-admin", StringComparison.OrdinalIgnoreCase))
+                return uri.Scheme + "://" + uri.Host.Substring(0, dot) + "-admin" + uri.Host.Substring(dot);
+            return uri.GetLeftPart(UriPartial.Authority);
+        }
+
+        /// <summary>The connection the web was read through (TaskRunnerCore.cs then opens other webs with it).</summary>
+        public static HttpRequestManager GetWebManager(this SPWeb web) => web.RequestManager;
+
+        /// <summary>The web at the URL, read through this connection (null when it can't be reached).</summary>
+        public static SPWeb GetWebById(this HttpRequestManager requestManager, string url, Pelvera.Windows.Application.UI.ProcessStatusUpdater updater, bool reload)
+        {
+            string errorMessage = string.Empty;
+            return requestManager.GetWeb(url, ref errorMessage, updater);
+        }
+
+        /// <summary>The web that resolves the server's URLs to their objects (032's SPWeb.GetRemoteObject): the connection's top web.</summary>
+        public static SPWeb GetObjectResolver(this HttpRequestManager requestManager)
+        {
+            string fileUrl = string.Empty;
+            return requestManager.Connect(requestManager.GetBaseURL(), ref fileUrl, null);
+        }
+
+        /// <summary>
+        /// Creates a site collection at the URL through the tenant administration at adminUrl (.44, online destinations);
+        /// false, with the server's message in status, when it can't be created.
+        /// </summary>
+        public static bool CreateSPOSubSite(this HttpRequestManager requestManager, string adminUrl, string title, string owner, string url, string template, int lcid, ref string status)
+        {
+            try
+            {
+                Csom.ClientContext context = requestManager.CreateClientContext(adminUrl);
+                Tenant tenant = new Tenant(context);
+                tenant.CreateSite(new SiteCreationProperties { Url = url, Title = title, Owner = owner, Template = template, Lcid = (uint)lcid });
+                context.ExecuteQuery();
+                status = string.Empty;
+                return true;
+            }
+            catch (Exception ex)
+            {
+                status = ex.Message;
+                return false;
+            }
+        }
+    }
+}

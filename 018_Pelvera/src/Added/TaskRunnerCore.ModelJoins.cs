@@ -1,0 +1,23 @@
+// TaskRunnerCore's steps in the form their callers hand them the program's web (032's SPWeb) where the step is written
+// over the client library's web of the same site: missing from the first commit. PrepareExport (.54) is called with the
+// destination web by .17 and .18, AssociateWorkflows (.47) with the destination list's web by .18; neither step reads
+// more of the web than the client context it opens, so each hands on with the same site's client web.
+#if MAIN_TASKRUNNERCORE
+using System.Collections.Generic;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    public partial class TaskRunnerCore
+    {
+        void PrepareExport(bool siteLevelPermissionMigrationRequired, SPWeb targetWeb, bool isItemLevel)
+        {
+            PrepareExport(siteLevelPermissionMigrationRequired, targetWeb.ToClientWeb(), isItemLevel);
+        }
+
+        string AssociateWorkflows(List<WorkflowDetails> details, SPWeb targetWeb)
+        {
+            return AssociateWorkflows(details, targetWeb.ToClientWeb());
+        }
+    }
+}
+#endif

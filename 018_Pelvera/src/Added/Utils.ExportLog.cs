@@ -1,0 +1,12 @@
+// The helper TaskRunnerCore.53 names its log entries by (Utils.GetExportLogPath(), missing from the first commit): the
+// workflow steps of .53 write their failures to the active error log under the path of that log.
+using Pelvera.Windows.Application.Logging;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    internal static class Utils
+    {
+        /// <summary>The path of the log the run writes its errors to.</summary>
+        public static string GetExportLogPath() => ErrorLog.ActiveErrorLogWriter.ErrorLogPath;
+    }
+}
