@@ -39,12 +39,12 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>A session with the term service that resolves managed metadata values.</summary>
-    public class ResolverSession
+    public partial class ResolverSession
     {
-        public class TermServiceClient
+        public partial class TermServiceClient
         {
             /// <summary>A term as the term service returns it.</summary>
-            public class TermRecord
+            public partial class TermRecord
             {
             }
         }

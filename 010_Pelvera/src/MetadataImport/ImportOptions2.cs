@@ -10,7 +10,7 @@ namespace MetadataImport {
 	/// value is never stored: the setter writes DBNull and the getter maps DBNull back to that
 	/// default, so a default survives a round trip without a stored value.
 	/// </summary>
-	public class ImportOptions2 : Evaluation.RecordBase {
+	public partial class ImportOptions2 : Evaluation.RecordBase {
 		
 		/// <summary>
 		/// Only the schema is built here. No row exists until a setter runs.

@@ -2,7 +2,9 @@
 // TaskRunnerCore partials read it by: missing from the first commit. Each member hands on to the 032 list it wraps, its
 // web or its connection. Callers: TaskRunnerCore.4 (IsMigratableListType), .15 (DataView, MigrateLinkFiles), .16
 // (SPListSchema), .18 (SetRequestCompleteDelegation), .25 (GetSPPlatformInformation, GetItemId), .32 (RootFolderType,
-// IsMOSSSharePointVersion), .36 (IsRoot), .61 (OnPremsiseLists).
+// IsMOSSSharePointVersion), .36 (IsRoot), .61 (OnPremsiseLists), .Export (GetStatus, GetCultureName,
+// GetTimeZoneOffset), .20 (TypedObject, DoesSupportContentApproval), .52 (GetJustURL, GetListTemplateName), .46
+// (VersionFamily, GetRawBaseURL, CreateContentType), .48 (DefaultViewUrl), .53 (GetServerControlDetails).
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -34,6 +36,12 @@ namespace Pelvera.XPlica.Exporting
 
             /// <summary>The list's field definitions (032's list XML) that .61 picks the on-premises export query by.</summary>
             public XmlElement OnPremsiseLists => list.List.fieldsXml;
+
+            /// <summary>The address of the list's default view (.48 opens its client context there).</summary>
+            public Uri DefaultViewUrl => new Uri(new Uri(list.List.ParentWeb.Url), list.List.DefaultViewUrl ?? string.Empty);
+
+            /// <summary>The 032 list itself, whose template and base type .20 writes to the rule row.</summary>
+            public SPList TypedObject => list.List;
         }
 
         /// <summary>
@@ -45,6 +53,53 @@ namespace Pelvera.XPlica.Exporting
             => list.List.RequestManager.SharepointType == SharePointType.SharePointOnline
                 ? ProcessManagement.ResourceHelper.SharepointON
                 : list.List.RequestManager.GetBaseURL();
+
+        /// <summary>The list's template number (.Export compares it with 104, 107, 108, 119 and 544 to pick the columns it rewrites).</summary>
+        public static int GetStatus(this IXPlicaList list) => list.List.ServerTemplate;
+
+        /// <summary>The culture name of the list's locale (the dates of its columns are read and written in it).</summary>
+        public static string GetCultureName(this IXPlicaList list) => new System.Globalization.CultureInfo(list.List.Locale).Name;
+
+        /// <summary>The offset of the list's time zone in minutes (as CurrentTimeOffset), added to its UTC dates.</summary>
+        public static int GetTimeZoneOffset(this IXPlicaList list) => list.List.TimeZone;
+
+        /// <summary>Whether the list's items need approval (.20 starts each file as a draft there).</summary>
+        public static bool DoesSupportContentApproval(this IXPlicaList list) => list.List.EnableModeration;
+
+        /// <summary>The list's URL, as .52 matches a user's list template mapping by the source list's URL.</summary>
+        public static string GetJustURL(this IXPlicaList list) => list.List.AbsoluteUrl;
+
+        /// <summary>The name of the list's template among its web's list templates; empty when the web lists none of that number.</summary>
+        public static string GetListTemplateName(this IXPlicaList list)
+        {
+            foreach (ListTemplate template in list.List.ParentWeb.GetListTemplates())
+            {
+                if (template.TemplateType == list.List.ServerTemplate)
+                    return template.TemlateName ?? string.Empty;
+            }
+            return string.Empty;
+        }
+
+        /// <summary>The server family of the list's web (.46 picks how content types are created by it).</summary>
+        public static SPVersionFamily VersionFamily(this IXPlicaList list) => list.List.ParentWeb.Version.Family;
+
+        /// <summary>The list's URL, the base URL of the report rows (as GetTargetAbsoluteURL).</summary>
+        public static string GetRawBaseURL(this IXPlicaList list) => list.List.AbsoluteUrl;
+
+        /// <summary>The URL of the list's web, where .53 opens its client context.</summary>
+        public static string GetServerControlDetails(this IXPlicaList list) => list.List.ParentWeb.Url;
+
+        /// <summary>
+        /// Creates the content type on the list's web and associates it with the list (.46); returns the server's error
+        /// text, empty when both succeeded.
+        /// </summary>
+        public static string CreateContentType(this IXPlicaList list, SPContentType contentType, ref string remarks)
+        {
+            string created = list.List.ContentTypes.CreateContentTypesCSOM(new List<SPContentType> { contentType });
+            if (!string.IsNullOrEmpty(created))
+                return created;
+            return list.List.ContentTypes.AssociateContentTypesCSOM(new List<string> { contentType.Name }) ?? string.Empty;
+        }
 
         /// <summary>The id the view log rows give as the source item: the list's own id (as .18 and .56 log lists).</summary>
         public static Guid GetItemId(this IXPlicaList list) => list.List.ID;

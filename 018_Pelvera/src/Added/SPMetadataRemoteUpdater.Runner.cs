@@ -1,5 +1,5 @@
 // The calls of the server-service client that the main TaskRunnerCore partials make and that its first edition does not
-// hold (missing from the first commit): .2 (solution packages), .5 (an item's own permissions), .19 (external-data
+// hold (missing from the first commit): .2 (solution packages), .3 (the constructor with its arguments in another order), .5 (an item's own permissions), .19 (external-data
 // identifiers), .24 (a document set's version), .26 (a list's own permissions), .32 (an item saved by its id), .39 (a
 // list item's system values). Each hands on to the service's operation (parts 036/037) that does it; where none does
 // (the solution packages, an external-data record by a column's filter value), it gives the answer its caller takes as
@@ -8,12 +8,19 @@ using System;
 using System.Collections.Generic;
 using Microsoft.SharePoint.Client;
 using Pelvera.SharePoint.Remoting;
+using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 
 namespace Pelvera.XPlica.Exporting.SOM
 {
     public partial class SPMetadataRemoteUpdater
     {
+        /// <summary>The form .3 opens the client in: the web's URL, its server version, its connection and its name.</summary>
+        public SPMetadataRemoteUpdater(string url, SPVersion version, HttpRequestManager requestManager, string name)
+            : this(url, name, requestManager, version)
+        {
+        }
+
         /// <summary>The features whose solution packages are copied to the destination. No operation of the service reads
         /// or writes a solution package, so there are none (.2 then copies nothing).</summary>
         public List<string> GetFeaturesList()

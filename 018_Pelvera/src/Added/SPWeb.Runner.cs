@@ -3,7 +3,8 @@
 // missing from the first commit. Each member hands on to what 032's classes (or the client library stand-in) already do.
 // Callers: TaskRunnerCore.cs (GetWebManager, GetWebById), .3 (GetLibraryRootFolderName), .4 (SourceWeb,
 // SourceSiteCollection, SourceSite, Version), .12 (SpVersion), .16 (implicitMajorVersion), .37 (GetUserProperties),
-// .44 (CreateSPOSubSite), .54 (GetTargetAdminURL), .56 (GetObjectResolver).
+// .44 (CreateSPOSubSite), .54 (GetTargetAdminURL), .56 (GetObjectResolver, GetObject), .52 (GetURL,
+// GetDestinationUser), .46 (VersionFamily, CreateContentTypeHierarchy), .50 (GetListByTitle).
 using System;
 using System.Collections.Generic;
 using System.Net;
@@ -115,6 +116,24 @@ namespace Pelvera.XPlica.Exporting
                 return uri.Scheme + "://" + uri.Host.Substring(0, dot) + "-admin" + uri.Host.Substring(dot);
             return uri.GetLeftPart(UriPartial.Authority);
         }
+
+        public static string GetURL(this SPWeb web) => web.Url;
+
+        /// <summary>The web's server family (.46 picks how content types are created by it).</summary>
+        public static SPVersionFamily VersionFamily(this SPWeb web) => web.Version.Family;
+
+        /// <summary>The web's list of that title (032's GetListbyTitle).</summary>
+        public static SPList GetListByTitle(this SPWeb web, string title) => web.GetListbyTitle(title);
+
+        /// <summary>Creates the chain of content types (parents first) on the web (.46); returns the server's error text, empty when created.</summary>
+        public static string CreateContentTypeHierarchy(this SPWeb web, List<SPContentType> contentTypes, ref string errorMessage)
+            => web.ContentTypes.CreateContentTypesCSOM(contentTypes) ?? string.Empty;
+
+        /// <summary>The destination user's id for a source logon name, with its logon name in loginName (032's QueryUserID).</summary>
+        public static string GetDestinationUser(this SPWeb web, string value, UserIDQueryType queryType, ref string loginName) => web.QueryUserID(value, queryType, ref loginName);
+
+        /// <summary>The object a URL names on the server and its kind (032's GetRemoteObject).</summary>
+        public static object GetObject(this SPWeb web, string url, ref RemoteObjectType objectType) => web.GetRemoteObject(url, ref objectType);
 
         /// <summary>The connection the web was read through (TaskRunnerCore.cs then opens other webs with it).</summary>
         public static HttpRequestManager GetWebManager(this SPWeb web) => web.RequestManager;

@@ -207,17 +207,6 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public const string Tilde = nameof(Tilde);
     }
 
-    internal static partial class CommonConstants
-    {
-        public const string CT_DATETIME = nameof(CT_DATETIME);
-        public const string CT_MANAGED_METADATA_TIME_ZONE = nameof(CT_MANAGED_METADATA_TIME_ZONE);
-        public const string CT_URL = nameof(CT_URL);
-        public const string ERROR_LOG_CATEGORY = nameof(ERROR_LOG_CATEGORY);
-        public const string ErrorSetSystemFieldValue = nameof(ErrorSetSystemFieldValue);
-        public const string MethodUndoFile = nameof(MethodUndoFile);
-        public const string MethodUpdateMetadataValue = nameof(MethodUpdateMetadataValue);
-    }
-
     internal static partial class CommonMessages
     {
         public const string ERROR = nameof(ERROR);

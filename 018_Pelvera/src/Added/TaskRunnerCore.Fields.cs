@@ -94,14 +94,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private ulong _entryItemCompleted;
         private ulong _entryItemErrors;
         private ulong _entryItemIgnored;
-        private int _entryItemsCount;
+        // The run's entry counts are doubles: .45 adds a list's child item count to them as Convert.ToDouble, and resets
+        // webs, lists and items in one chained assignment.
+        private double _entryItemsCount;
         private int _entryListCompleted;
-        private int _entryListErrors;
+        // ulong as the item error counters: .63 adds a web's list and sub-web counts to it as ulong.
+        private ulong _entryListErrors;
         private int _entryListIgnored;
-        private int _entryListsCount;
+        private double _entryListsCount;
         private double _entryProcessedSize;
         private int _entryWebCompleted;
-        private int _entryWebErrors;
+        private ulong _entryWebErrors;
         private int _entryWebIgnored;
         private StreamWriter _errorActivityLogWriter;
         private string _errorMessageListtemp;

@@ -62,7 +62,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private string _referenceColumnRemarks = string.Empty;
         private string _siteRelativeDestiantionPath = string.Empty;
         private string _folderTitle = string.Empty;
-        private int _entryWebsCount;
+        private double _entryWebsCount;
         private double _overallProgressIndex;
 
         private ITaskRunnerEventSource _eventSource

@@ -28,7 +28,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private Dictionary<IXPlicaList, SPField> _listWithLookupColumns;
 
         // Site columns that could not be created on the destination yet (.18, .44, .45, .56).
-        private IList _unresolvedSiteColumns;
+        private List<SPField> _unresolvedSiteColumns;
         // Taxonomy fields whose term store could not be resolved (.20, .22, .39).
         private IList _unresolvedTaxonomyFields;
         // The web templates of the source and destination site (.2, .7, .23, .44).

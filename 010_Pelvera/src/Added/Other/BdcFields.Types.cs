@@ -98,12 +98,12 @@ namespace d
 namespace ListValueSplitter
 {
     /// <summary>Encodes field names and splits multi-value field text.</summary>
-    public static class FieldNameEncoder
+    public static partial class FieldNameEncoder
     {
     }
 
     /// <summary>Formats values for a quoted list.</summary>
-    public static class CsvFormatter
+    public static partial class CsvFormatter
     {
     }
 }

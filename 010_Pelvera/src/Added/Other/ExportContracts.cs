@@ -69,6 +69,13 @@ namespace ExportContracts
             return TaskSettingsCSVFile;
         }
 
+        /// <summary>The task's list of processed items (MetadataImport's ExportJob writes its DataWriter there; TemplateHost
+        /// names it GetSourceSite).</summary>
+        protected string __n24a8e812a644296a5c4b74e5()
+        {
+            return TaskSettingsProcessedItemsFile;
+        }
+
         /// <summary>True for a task created through the re-import feature, whose rows carry complete paths.</summary>
         protected bool __nccce10372b1a008d6c86f717()
         {

@@ -86,7 +86,7 @@ namespace Export.Data
 {
     /// <summary>An import project's table loader (Export.Data's ImportJob.TableLoader and MetadataDataSet.Writer;
     /// App.Models' ImportJob.Loader): the project it serves, its source and the project's identification.</summary>
-    public class MetadataWriter
+    public partial class MetadataWriter
     {
         private readonly string projectType;
 

@@ -29,13 +29,6 @@ namespace Export.Data
         private DataTable previewTable;
         private bool checkDestinationPath;
         private string importMode;
-
-        /// <summary>The source of a file share project's rows: the project's identification, as App.Models'
-        /// MetadataImportSet hands its job the task's (ImportTaskBase.__n935c…).</summary>
-        public string GetMetadataFilePath()
-        {
-            return TaskName;
-        }
     }
 
     public partial class SummaryPropertySource

@@ -3,7 +3,7 @@
 namespace MetadataImport
 {
     /// <summary>The import project that ImportDocument is (a target's name and type).</summary>
-    public abstract class TemplateHost : Contracts.DataProjectBase
+    public abstract partial class TemplateHost : Contracts.DataProjectBase
     {
         protected TemplateHost(string targetName, string targetType) : base(targetName, targetType)
         {
@@ -22,7 +22,7 @@ namespace MetadataImport
     {
     }
 
-    public class SourceTable : Evaluation.RecordBase
+    public partial class SourceTable : Evaluation.RecordBase
     {
     }
 
@@ -30,7 +30,7 @@ namespace MetadataImport
     {
     }
 
-    public class QueryContext : Evaluation.RecordBase
+    public partial class QueryContext : Evaluation.RecordBase
     {
     }
 
@@ -59,21 +59,7 @@ namespace MetadataImport
         }
     }
 
-    /// <summary>Connects to the source of a working mode.</summary>
-    public class SourceConnector
-    {
-        public SourceConnector(string workingMode)
-        {
-        }
-    }
-
-    /// <summary>ExportJob's exporter of a working mode.</summary>
-    public class OAM3I
-    {
-        public OAM3I(string workingMode)
-        {
-        }
-    }
+    // SourceConnector and OAM3I (the source handler of a working mode) are in Added/Other/SettingsTables.R3.cs.
 }
 
 namespace a
@@ -82,7 +68,7 @@ namespace a
     {
     }
 
-    public class ProfileSchema : Contracts.EditableRowBase
+    public partial class ProfileSchema : Contracts.EditableRowBase
     {
     }
 
@@ -119,7 +105,7 @@ namespace Export.Data
     {
     }
 
-    public class SummaryPropertyAccessor : Contracts.EditableRowBase
+    public partial class SummaryPropertyAccessor : Contracts.EditableRowBase
     {
     }
 }

@@ -30,7 +30,9 @@ namespace App.Models
             Move,
             Delete,
             ExcludeErrorsAndWarning,
-            IncludeWarningsOnly
+            IncludeWarningsOnly,
+            // The value App.Models' MoveSettings reads back from an unset cell (it stores zero as DBNull).
+            DoNotMove = None
         }
     }
 }

@@ -15,7 +15,7 @@ namespace App.Models {
     ///<summary>
     ///Represents an object which is used to represent the settings to be used during import
     ///</summary>
-    public class MetadataImportSettings : SettingsRecord {
+    public partial class MetadataImportSettings : SettingsRecord {
 
         /// <summary>
         /// Builds an empty table with a fixed column layout. The accessors below look columns up by

@@ -10,7 +10,7 @@ namespace Export.Data
 	/// fixed default, and many setters store that default back as DBNull, so a value round-trips
 	/// whether or not it was ever set.
 	/// </summary>
-	public class ColumnMappingSettings:Contracts.EditableRowBase
+	public partial class ColumnMappingSettings:Contracts.EditableRowBase
 	{
 		
 		/// <summary>

@@ -7,7 +7,7 @@ namespace Export.Data
     /// <summary>
     /// List of string values held in a data table.
     /// </summary>
-    public class StringTable
+    public partial class StringTable
     {
         #region Instance Variables
 

@@ -60,11 +60,7 @@ namespace Pelvera.XPlica.Exporting.Model
         NoChange = UseDefault,
         AssignContent = Specified,
         ClearContent = FromSharePoint,
-        AssignMetadata = FromMetadata,
-        // The names TaskRunnerCore_CoUpU reads: the content type is kept as it is, or the source's is mapped (added to the
-        // destination list when it lacks it).
-        Keep = UseDefault,
-        MapToSourceContentType = FromSharePoint
+        AssignMetadata = FromMetadata
     };
 
     /// <summary>

@@ -5,5 +5,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         string GetQueryString();
 
         ListItemExportHandlerType ExportHandlerType { get; }
+
+        void Prepare(TaskRunnerCore runnerCore, IXPlicaList sourceList, SPFolder destinationFolder, bool doesListCreatedbyXPlica);
+
+        void Prepare(TaskRunnerCore runnerCore, IXPlicaList sourceList, SPFolder destinationFolder, bool doesListCreatedbyXPlica, string postId);
+
+        void Export(ItemResult itemResult);
     }
 }

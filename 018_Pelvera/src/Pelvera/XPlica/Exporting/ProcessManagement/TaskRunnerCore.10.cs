@@ -506,7 +506,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 				// Where check-out is required on newer servers, the file goes through prepare,
 				// begin and check-in instead of a direct stream import.
-				if (((int)_destinationList.ParentWeb.RequestManager.ServerVersion > 1) && checkoutRequired)
+				if (((int)_destinationList.ParentWeb.RequestManager.ServerVersion.Family > 1) && checkoutRequired)
 				{
 					if (PrepareFileImport(destinationFile, sourceFileURL, 1) && BeginFileImport(destinationFile, 1))
 					{

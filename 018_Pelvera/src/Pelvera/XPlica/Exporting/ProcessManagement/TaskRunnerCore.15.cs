@@ -182,7 +182,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 // Only non-empty results are stored, so an item with no 2013
                                 // workflows never gets a map entry.
-                                List<string> _workflows = GetWorkflowInstances2013(sourceFolder.ParentPath);
+                                List<string> _workflows = GetWorkflowInstances2013(sourceFolder.ParentPath.AssociatedItem);
                                 if (_workflows.Count > 0)
                                 {
                                     _workflowInstances2013.Add(destinationSPFolder.ParentPath.AssociatedItem, _workflows);

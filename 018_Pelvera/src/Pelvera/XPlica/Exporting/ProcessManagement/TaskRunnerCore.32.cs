@@ -15,7 +15,7 @@ using Pelvera.Windows.Application.Logging;
 using C = Pelvera.XPlica.Exporting.Constants;
 using AppConstants = Pelvera.XPlica.Exporting.ProcessManagement.ConstantsApp;
 using SPConstants = Pelvera.XPlica.Exporting.ProcessManagement.ConstantsSP;
-using CommonConstants = Pelvera.XPlica.Exporting.ProcessManagement.CommonConstants;
+using CommonConstants = Pelvera.XPlica.Exporting.CommonConstants;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -305,8 +305,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                                 // so the next post starts fresh.
                                                                 if (itemLevel > 0)
                                                                 {
-                                                                    psitExport = new GenericRequestHandler<ItemExportHandler>(this as ItemExportHandler,
-new object[] { _newsFeedFolder, _newsFeedRelativeURL, destinationFolder, innerProcessIndex, doesListCreatedByXPlica, sourceItem.ID.ToString() }
+                                                                    psitExport = new GenericRequestHandler<ItemExportHandler>(this,
+_newsFeedFolder, _newsFeedRelativeURL, destinationFolder, innerProcessIndex, doesListCreatedByXPlica, sourceItem.ID.ToString()
 
                                                                     );
 

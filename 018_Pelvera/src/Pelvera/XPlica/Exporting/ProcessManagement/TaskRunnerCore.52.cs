@@ -13,6 +13,7 @@ using static Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using Web = Pelvera.SharePoint.Remoting.SPWeb;
 using TermSetInformation = Pelvera.SharePoint.Remoting.TaxonomyDetails;
+using NodeItem = Pelvera.SharePoint.Remoting.NavigationNodes;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
@@ -55,11 +56,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 {
                                     var termSetInfo = new TermSetInformation();
                                     termSetInfo.TermSetName = termSet.Name;
-                                    termSetInfo.TermSetID = termSet.Id.ToString();
-                                    termSetInfo.TermGroupID = termGroup.Id.ToString();
-                                    termSetInfo.TermGroupName = termGroup.Name;
+                                    termSetInfo.TermSetGUID = termSet.Id.ToString();
+                                    termSetInfo.TaxonomyGroupGUID = termGroup.Id.ToString();
+                                    termSetInfo.TaxonomyGroupName = termGroup.Name;
                                     termSetInfo.TermStoreName = termStoreName;
-                                    termSetInfo.TermStoreId = termStoreId;
+                                    termSetInfo.TermStoreGUID = termStoreId;
                                     termSetInformation.Add(termSetInfo);
                                 }
                             }

@@ -22,6 +22,7 @@ using DocumentFormat.OpenXml.CustomProperties;
 
 using RemotingConstants = Pelvera.SharePoint.Remoting.RemotingConstants;
 using ExtendedList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using ExtendedColumn = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
@@ -81,7 +82,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 // URL values are resolved against the source server before any
                                 // version lookup. The duplicate column output is not used here.
-                                column.ColumnValue = _sourceList.Server().RequestManager.UrlResolver().ResolveUrl(_sourceList.Server().LibraryUtility(), _sourceList.Server().RequestManager,
+                                column.ColumnValue = _sourceList.Server.RequestManager.UrlResolver().ResolveUrl(_sourceList.Server.LibraryUtility(), _sourceList.Server.RequestManager,
                                     column.ColumnValue.ToString(), _sourceList, ref duplicateColumn);
                             }
                         }
@@ -224,7 +225,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             // On servers whose version value is below 2, the
                                             // modified date is read from the content-modified
                                             // field instead.
-                                            if ((int)_sourceList.Server().GetServerInfo().GetVersion() < 2)
+                                            if ((int)_sourceList.Server.GetServerInfo().GetVersion() < 2)
                                             {
                                                 value = listItemProperties[RemotingConstants.LISTITEM_CONTENT_MODIFIED];
                                             }

@@ -22,7 +22,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 	{
 		/// <summary>
 		/// Replaces the task-name and destination-user placeholders only when either the file or
-		/// the folder approver-comment option is KeepAsIs; otherwise the input comes back
+		/// the folder approver-comment option is FromSource; otherwise the input comes back
 		/// unchanged. A null comment or a null destination user name throws inside the try, so the
 		/// result is then an empty string.
 		/// </summary>
@@ -33,7 +33,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 			try
 			{
 				result = approverComments;
-				if (_columnMappingSettings.MetadataSettings.FileApproverCommentsOption == ApproverCommentOptions.KeepAsIs || _columnMappingSettings.MetadataSettings.FolderApproverCommentsOption == ApproverCommentOptions.KeepAsIs)
+				if (_columnMappingSettings.MetadataSettings.FileApproverCommentsOption == ApproverCommentOptions.FromSource || _columnMappingSettings.MetadataSettings.FolderApproverCommentsOption == ApproverCommentOptions.FromSource)
 				{
 					// Applies the same separator replacement to the destination user name unless
 					// that name already contains the replacement separator.
@@ -87,9 +87,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 			_actionTime = DateTime.Now;
 			_actionStatusIndex = 0;
 			UpdateRunnerUI(_actionName, _index, TaskRunnerCore.UIUpdateState.Migration);
-			// PrepareFolderImport is not called at all when the folder option is Keep; in that
+			// PrepareFolderImport is not called at all when the folder option is DoNotImport; in that
 			// case nothing is tracked and the method returns true.
-			if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption != ContentTypeOptions.Keep && PrepareFolderImport(targetFolder, sourceFolder))
+			if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption != ContentTypeOptions.DoNotImport && PrepareFolderImport(targetFolder, sourceFolder))
 			{
 				_actionResult = 1;
 				string errorMessage = string.Empty;
@@ -309,10 +309,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						// _x64updater is not null further down.
 						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 						{
-							// Only MapToSourceContentType tries to add the type. With any other
+							// Only FromSource tries to add the type. With any other
 							// option, the method returns an empty string and leaves the content
 							// type unset.
-							if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.MapToSourceContentType)
+							if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.FromSource)
 							{
 								List<contentType> sourceContentTypes = new List<contentType>();
 								string[] associationErrors = new string[0];
@@ -421,7 +421,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 						{
-							if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.MapToSourceContentType)
+							if (_columnMappingSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.FromSource)
 							{
 								List<contentType> sourceContentTypes = new List<contentType>();
 								string[] associationErrors = new string[0];
@@ -529,7 +529,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						if (_x64updater != null && _x64updater.CanUpdateSystemMetadata || (int)_destinationList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() > 1)
 						{
-							if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.MapToSourceContentType)
+							if (_columnMappingSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.FromSource)
 							{
 								List<contentType> sourceContentTypes = new List<contentType>();
 								string[] associationErrors = new string[0];

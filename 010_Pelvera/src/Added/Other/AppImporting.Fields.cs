@@ -1,0 +1,36 @@
+// The other halves of App.Importing's request records (missing from the first commit): the fields their properties
+// read and write (SyncRequest's envelope, entries, sources and mappings; ResponseState's request, body and options;
+// CallContext's request and options; FolderQuery's options, traversal and folder mode).
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using CallbackContracts;
+using __n9571a7e38acef1757c493517;
+
+namespace App.Importing
+{
+    public partial class SyncRequest
+    {
+        private __n0767a9efde960dde83b429fe[] po, pp;
+        private ImportContext pq;
+        private Dictionary<CacheKey, StringCollection> pr;
+    }
+
+    public partial class ResponseState
+    {
+        private ContentItem rm, rk;
+        private FileIdentity rl;
+    }
+
+    public partial class CallContext
+    {
+        private ImportContext ql;
+        private ContentItem qi;
+    }
+
+    public partial class FolderQuery
+    {
+        private ContentItem sm;
+        private Pelvera.Dockit.Importing.ProcessManagement.FolderTraversalOption v7lf2Z;
+        private DocumentExporter.FolderOption sn;
+    }
+}

@@ -1,0 +1,16 @@
+// The other halves of App.Models' settings tables (missing from the first commit): the child tables that
+// MetadataImportSettings (its import profiles, field mappings and column lookups) and OptionsRow (its rows) hand out.
+namespace App.Models
+{
+    public partial class MetadataImportSettings
+    {
+        private FileNameTable eh;
+        private EntryTable ei;
+        private ColumnLookup YRzw9Z = new ColumnLookup();
+    }
+
+    public partial class OptionsRow
+    {
+        private RowCollection rowCollection;
+    }
+}

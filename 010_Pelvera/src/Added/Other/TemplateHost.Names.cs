@@ -1,0 +1,71 @@
+// MetadataImport's import project base (TemplateHost) under the names ImportDocument calls it by, missing from the
+// first commit. They are the task settings' own (DocKIT's TaskBase), the same that MetadataImport's ExportJob reads
+// through ExportContracts.ImportTaskBase's names (given in brackets).
+namespace MetadataImport
+{
+    public abstract partial class TemplateHost
+    {
+        /// <summary>The task type, which picks the handlers (__n092b…).</summary>
+        protected string GetWorkingMode()
+        {
+            return TaskType;
+        }
+
+        /// <summary>The saved settings to read, "" for a task not saved yet (PF7lmZ).</summary>
+        protected string GetSelfPath()
+        {
+            return System.IO.File.Exists(TaskSettingsFile) ? TaskSettingsFile : "";
+        }
+
+        /// <summary>Reads and saves the settings in the given folder instead of the tasks folder (bZ0Yj).</summary>
+        protected void SetCustomFilePath(string settingsPath)
+        {
+            TaskSettingsPath = settingsPath;
+        }
+
+        /// <summary>Takes the task type and source task from the settings just read (EAkKk).</summary>
+        protected void EraseObsoleteAttributes()
+        {
+            RetrieveTaskDetailsFromDataSet();
+        }
+
+        /// <summary>Marks the settings to be written by the next Save (pYnjl).</summary>
+        protected void IsReCreateProcess(bool value)
+        {
+            SetDirty(value);
+        }
+
+        /// <summary>The task's folder, where the reports are copied (__ne2ec…).</summary>
+        protected string GetSynchronizedTextFilePath()
+        {
+            return TaskSettingsFolderPath;
+        }
+
+        /// <summary>The task name, which identifies the task to the source handler (__n935c…).</summary>
+        protected string GetDocumentStorageServer()
+        {
+            return TaskName;
+        }
+
+        /// <summary>The task's list of items to import, the export handler's file (oCBFgZ).</summary>
+        protected string GetDestinationSharePointObjectName()
+        {
+            return TaskSettingsCSVFile;
+        }
+
+        /// <summary>The task's list of processed items, the table handler's file (__n24a8…).</summary>
+        protected string GetSourceSite()
+        {
+            return TaskSettingsProcessedItemsFile;
+        }
+    }
+
+    /// <summary>The OLE DB connection string of a metadata or data file (Contracts.ConnectionStringHelper).</summary>
+    internal static class DataFileConnection
+    {
+        internal static string Build(string filePath, ref string tableName)
+        {
+            return Contracts.ConnectionStringHelper.Build(filePath, ref tableName);
+        }
+    }
+}

@@ -1,0 +1,90 @@
+// The run's list, field, content type, folder, file, item and web (RemoteObjectModel's list and field classes over
+// 032's SPList/SPField; 032's SPContentType, SPFolder, SPFile, SPListItem, SPWeb, SPVersion) under the hashed names the
+// content-type update partial (TaskRunnerCore_CoUpU) reads them by: missing from the first commit. Each is named for
+// what its callers do with it and hands on to the 032 member that does it (RemoteObjectModel already gives the same
+// hashed names to its field's names, e.g. d6vDpZ, and to the list's URL, __na125081a0ea7a5c88b26f709). Also the field's
+// key, log name and destination type as TaskRunnerCore.Export and .59 read them.
+using System;
+using System.Collections.Generic;
+using Pelvera.SharePoint.Remoting;
+using ListField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
+
+namespace Pelvera.XPlica.Exporting
+{
+    internal static class RemoteModelHashedMembers
+    {
+        extension(SPContentType contentType)
+        {
+            /// <summary>The content type's id (CoUpU tests its prefix and writes it to the item's content type id column).</summary>
+            public string xRXJGZ => contentType.ID;
+            /// <summary>The content type's name (written to the item's content type column, listed for association).</summary>
+            public string __ne4a280d20f0fb19bff4121a7 => contentType.Name;
+        }
+
+        // The list.
+        /// <summary>The list's content type of that name (null when the list has none).</summary>
+        public static SPContentType __n1d8bd7d07fbeb69987a04b90(this IXPlicaList list, string name) => list.List.ContentTypes[name];
+
+        /// <summary>
+        /// Associates the (source) content type with the list, under its name; returns the server's error text, empty
+        /// when it was associated.
+        /// </summary>
+        public static string __n21273521aa95c44c159546a3(this IXPlicaList list, SPContentType contentType, ref string associatedName)
+        {
+            if (contentType == null)
+                return string.Empty;
+            associatedName = contentType.Name;
+            return list.List.ContentTypes.AssociateContentTypesCSOM(new List<string> { contentType.Name }) ?? string.Empty;
+        }
+
+        /// <summary>Drops the list's content types read so far, so the next lookup reads the newly associated ones.</summary>
+        public static void __n0bbd361442aae25a93022d76(this IXPlicaList list) => list.List.ResetContentTypes();
+
+        /// <summary>The list's name, as the server-service client's content type association names the list.</summary>
+        public static string BYp5WZ(this IXPlicaList list) => list.List.Title;
+
+        /// <summary>The list's id (the source item id of the report row).</summary>
+        public static Guid __n75d6f53eed260574c386292f(this IXPlicaList list) => list.List.ID;
+
+        /// <summary>Whether the list keeps drafts (minor versions): a new file then starts as a draft rather than pending.</summary>
+        public static bool __n1c5b1d8e326d96069b1abf1a(this IXPlicaList list) => list.List.EnableMinorVersion;
+
+        // The field: the value in the form the field stores it (032's GetCompiledValue); returns the warning text, empty when it fits.
+        public static string BAdatZ(this ListField field, string value, ref string compiledValue, ref string compiledText, bool flag)
+            => field.Field.GetCompiledValue(value, ref compiledValue, ref compiledText);
+
+        // The field's key and name in the export's per-version metadata (TaskRunnerCore.Export): its internal name, and
+        // the name the error log gives it; and the type it has at the destination (.59), which the migration creates
+        // the column with: its own type.
+        public static string GetKey(this ListField field) => field.Field.InternalName;
+        public static string ConnectText(this ListField field) => field.Field.DisplayName;
+        extension(ListField column)
+        {
+            public string DestinationFieldType => column.Field.Type;
+        }
+
+        // The folder.
+        /// <summary>The folder's URL.</summary>
+        public static string __na125081a0ea7a5c88b26f709(this SPFolder folder) => folder.AbsoluteUrl;
+        /// <summary>The folder's list (whose URL is the report row's base URL).</summary>
+        public static IXPlicaList __nd8854e557838932bfe799d76(this SPFolder folder) => new IXPlicaList(folder.ContainingList);
+        /// <summary>The folder's item id.</summary>
+        public static int __n75d6f53eed260574c386292f(this SPFolder folder) => folder.ID;
+
+        /// <summary>Saves the folder's metadata set so far; false when the server refused it.</summary>
+        public static bool D9k1V(this SPFolder folder)
+        {
+            string errorMessage = string.Empty;
+            return folder.UpdateMetadata(ref errorMessage);
+        }
+
+        // A metadata value set on the object before it is saved (032's SetMetadataValue); returns the warning text.
+        public static string __n0dbb4f2970696647f5a04bd4(this SPFolder folder, string internalName, string value) => folder.SetMetadataValue(internalName, value);
+        public static string __n0dbb4f2970696647f5a04bd4(this SPFile file, string internalName, string value) => file.SetMetadataValue(internalName, value);
+        public static string __n0dbb4f2970696647f5a04bd4(this SPListItem item, string internalName, string value) => item.SetMetadataValue(internalName, value);
+
+        // The web's server version, and its family (CoUpU compares it as a number: above 1 is 2010 or later).
+        public static SPVersion __nb51a80b70327edd44be69cbd(this SPWeb web) => web.Version;
+        public static SPVersionFamily __n1c94c7bc37d47bde89cffede(this SPVersion version) => version.Family;
+    }
+}

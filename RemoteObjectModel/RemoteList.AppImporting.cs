@@ -1,0 +1,25 @@
+// The remote list and field under two more names that the other version's importer (part 010: App.Importing's
+// MappingSet) reads them by, missing from the first commit: whether a field must hold a value, and the internal name
+// of a list's field found by its name.
+namespace __n9571a7e38acef1757c493517
+{
+    public partial class __n91f896a55e0fb7e0201555a4
+    {
+        /// <summary>The internal name of the list's field of that (display or internal) name; the name itself when the
+        /// list has no such field.</summary>
+        public string __nf5bb058c85b013f27350c177(string name)
+        {
+            __nd840af5e531319a76129f339 field = __nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(name);
+            return field != null ? field.d6vDpZ() : name;
+        }
+    }
+
+    public partial class __nd840af5e531319a76129f339
+    {
+        /// <summary>True when the field must hold a value (023's updater reads it as isRequired).</summary>
+        public bool __nebf296fcac8fda7c76028b0c()
+        {
+            return IsRequired();
+        }
+    }
+}
