@@ -49,6 +49,12 @@ namespace BdcFields
         {
             return ResolveAudiences(audienceNames, out resolvedAudiences);
         }
+
+        /// <summary>The version of the server's import service (SiteInfo).</summary>
+        internal SourceDefinition czk
+        {
+            get { return sourceDefinition; }
+        }
     }
 
     public partial class SourceDefinition
@@ -58,6 +64,54 @@ namespace BdcFields
         internal string WebServiceClientSupportLevel()
         {
             return string.Format("{0}.{1}.{2}.{3}", versionMajor, versionMinor, buildMajor, buildMinor);
+        }
+    }
+
+    public partial class LibraryInfo
+    {
+        /// <summary>The site the library is in.</summary>
+        internal SiteContext sl5SsZ
+        {
+            get { return site; }
+        }
+
+        /// <summary>The library as the site's list collection names it (its id: the Lists service takes it as the list
+        /// name, the metadata service as the list's Guid).</summary>
+        internal string deo
+        {
+            get { return url; }
+        }
+
+        /// <summary>The site's column mapper (SiteContext.License), through which the library's managed metadata and
+        /// lookup values are resolved.</summary>
+        internal d.ColumnMapper Eqk0U
+        {
+            get { return site.License; }
+        }
+    }
+
+    /// <summary>The sub-folders (adp) and files (ioA4Z) of an item, as RemoteAuthenticator's listing fills them.</summary>
+    public partial class FolderData : System.IDisposable
+    {
+        internal System.Collections.Generic.List<SharePointItem> adp;
+        internal System.Collections.Generic.List<RemoteDocument> ioA4Z;
+
+        /// <summary>The sub-folders (SharePointItem.ChildItems).</summary>
+        internal System.Collections.ObjectModel.ReadOnlyCollection<SharePointItem> dci
+        {
+            get { return adp.AsReadOnly(); }
+        }
+
+        public void Dispose()
+        {
+            if (adp != null)
+            {
+                adp.Clear();
+            }
+            if (ioA4Z != null)
+            {
+                ioA4Z.Clear();
+            }
         }
     }
 
@@ -144,6 +198,35 @@ namespace BdcFields
         internal static bool pJdFkZ(this RemoteAuthenticator authenticator, string url, out NameValueCollection properties)
         {
             return authenticator.RequestParameters(url, out properties);
+        }
+    }
+}
+
+namespace ListValueSplitter
+{
+    public static partial class FieldNameEncoder
+    {
+        /// <summary>A field's name as the server keys its values: the internal form of the name, each character a name
+        /// can't hold written as _xHHHH_ ("Doc Type" gives Doc_x0020_Type).</summary>
+        public static string __nf642d4821b67aa20eb580cb8(string fieldName)
+        {
+            return System.Xml.XmlConvert.EncodeName(fieldName);
+        }
+    }
+}
+
+namespace DocumentImport
+{
+    public abstract partial class ExportTaskBase
+    {
+        private static string sessionIdentity = System.Security.Principal.WindowsIdentity.GetCurrent().Name;
+
+        /// <summary>The account the import runs as, sent as the author and editor of what is uploaded through the
+        /// server's import service (RemoteAuthenticator).</summary>
+        public static string SessionIdentity
+        {
+            get { return sessionIdentity; }
+            set { sessionIdentity = value; }
         }
     }
 }

@@ -48,7 +48,7 @@ namespace BdcFields
     }
 
     /// <summary>A library of a site (SiteContext.Lists).</summary>
-    public class LibraryInfo
+    public partial class LibraryInfo
     {
         private readonly SiteContext site;
         private readonly string url;
@@ -64,7 +64,7 @@ namespace BdcFields
     // itself to SharePointItem's constructor (alias in the project file).
 
     /// <summary>The folder details of an item (SharePointItem.FolderInfo).</summary>
-    public class FolderData
+    public partial class FolderData
     {
     }
 }

@@ -18,7 +18,7 @@ namespace DocumentImport
     }
 
     /// <summary>The base of DocumentImporter.</summary>
-    public abstract class ExportTaskBase
+    public abstract partial class ExportTaskBase
     {
     }
 

@@ -43,13 +43,7 @@ namespace MetadataImport
     {
     }
 
-    /// <summary>Writes the export files of a working mode.</summary>
-    public class ExportFileHandler
-    {
-        public ExportFileHandler(string workingMode)
-        {
-        }
-    }
+    // ExportFileHandler (the export files of a working mode) is in Added/Other/SettingsTables.R3.cs.
 
     /// <summary>Writes the project's data of a working mode.</summary>
     public class DataWriter

@@ -124,6 +124,12 @@ namespace Export.Data
         {
             get { return auxiliaryFilePath; }
         }
+
+        /// <summary>The log file the entries are read from (LoadFromXml).</summary>
+        public string LogFilePath
+        {
+            get { return xmlFilePath; }
+        }
     }
 
     public partial class MetadataDataSet
@@ -166,6 +172,77 @@ namespace MetadataImport
         public bool SetDescription()
         {
             return Save();
+        }
+    }
+
+    /// <summary>
+    /// The export files of a working mode (ImportDocument.ExportHandler, ExportJob.OutputWriter): Export.Data's import log
+    /// (FileEntryTable, ImportJob.ImportWriter) under these projects' names – the entries written to the task's list of
+    /// items (DestinationSite/dcc = ExportPath, SetDescription/adk = ExportToFile), read from its log file
+    /// (LoadConfiguredDetails/JBM4O = LoadFromXml; ConfirmReportPath/dce), its auxiliary file being the error report
+    /// (ReportPathForManualUse/mil4K, ErrorPath/dcf). A handler made for a working mode alone is handed neither file.
+    /// </summary>
+    public class ExportFileHandler : Export.Data.FileEntryTable
+    {
+        public ExportFileHandler(string workingMode) : base(workingMode, string.Empty, string.Empty, string.Empty)
+        {
+        }
+
+        public string DestinationSite
+        {
+            get { return ExportPath; }
+            set { ExportPath = value; }
+        }
+
+        public string dcc
+        {
+            get { return ExportPath; }
+            set { ExportPath = value; }
+        }
+
+        public void SetDescription()
+        {
+            ExportToFile();
+        }
+
+        public void adk()
+        {
+            ExportToFile();
+        }
+
+        public bool LoadConfiguredDetails()
+        {
+            return LoadFromXml();
+        }
+
+        public string ConfirmReportPath
+        {
+            get { return LogFilePath; }
+        }
+
+        public string dce
+        {
+            get { return LogFilePath; }
+        }
+
+        public string ReportPathForManualUse
+        {
+            get { return AuxiliaryFilePath; }
+        }
+
+        public string mil4K
+        {
+            get { return AuxiliaryFilePath; }
+        }
+
+        public string ErrorPath
+        {
+            get { return AuxiliaryFilePath; }
+        }
+
+        public string dcf
+        {
+            get { return AuxiliaryFilePath; }
         }
     }
 
