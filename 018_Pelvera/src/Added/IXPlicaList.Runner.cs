@@ -1,10 +1,11 @@
 // More of the run's list (IXPlicaList: RemoteObjectModel's list over 032's SPList) under the names the main version's
 // TaskRunnerCore partials read it by: missing from the first commit. Each member hands on to the 032 list it wraps, its
 // web or its connection. Callers: TaskRunnerCore.4 (IsMigratableListType), .15 (DataView, MigrateLinkFiles), .16
-// (SPListSchema), .18 (SetRequestCompleteDelegation), .25 (GetSPPlatformInformation, GetItemId), .32 (RootFolderType,
-// IsMOSSSharePointVersion), .36 (IsRoot), .61 (OnPremsiseLists), .Export (GetStatus, GetCultureName,
-// GetTimeZoneOffset), .20 (TypedObject, DoesSupportContentApproval), .52 (GetJustURL, GetListTemplateName), .46
-// (VersionFamily, GetRawBaseURL, CreateContentType), .48 (DefaultViewUrl), .53 (GetServerControlDetails).
+// (SPListSchema), .18 (SetRequestCompleteDelegation), .20 (TypedObject, DoesSupportContentApproval), .23
+// (GetFileFolderObjectType), .25 (GetSPPlatformInformation, GetItemId), .32 (RootFolderType, IsMOSSSharePointVersion),
+// .36 (IsRoot), .46 (VersionFamily, GetRawBaseURL, CreateContentType), .48 (DefaultViewUrl), .52 (GetJustURL,
+// GetListTemplateName), .53 (GetServerControlDetails), .61 (OnPremsiseLists), .Export (GetStatus, GetCultureName,
+// GetTimeZoneOffset).
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -100,6 +101,12 @@ namespace Pelvera.XPlica.Exporting
                 return created;
             return list.List.ContentTypes.AssociateContentTypesCSOM(new List<string> { contentType.Name }) ?? string.Empty;
         }
+
+        /// <summary>
+        /// The list's base type (1 for a document library, whose files take a column's default as RPC text: .23 hands
+        /// AddFileMetadata the second value the field builds then, the compiled value otherwise).
+        /// </summary>
+        public static int GetFileFolderObjectType(this IXPlicaList list) => list.List.BaseType;
 
         /// <summary>The id the view log rows give as the source item: the list's own id (as .18 and .56 log lists).</summary>
         public static Guid GetItemId(this IXPlicaList list) => list.List.ID;

@@ -3,7 +3,7 @@
 // read them by: missing from the first commit. Each hands on to what 032's classes already do. Callers: TaskRunnerCore.cs
 // (GetProxyFile, SetFolder), .12 (OpenBinaryStream, Length, OpenWriteStream), .18 (ConvertLookupValuesToCAMLFormat),
 // .31 (History), .33 (RemoveDefault, DefaultUser), .44 (Schema, FieldSchemaCollection, Field, ManageLookUpValue,
-// GetItemAtIndex).
+// GetItemAtIndex), .48 (SPList.Id), .50 (SPListItem.List), .61 (SPListItem.Folder), .23 (Template.webTemplateId).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -55,6 +55,22 @@ namespace Pelvera.XPlica.Exporting
         extension(SPList spList)
         {
             public SPFieldCollection FieldSchemaCollection => spList.Fields;
+            /// <summary>The list's id (.48 hands the destination's history and task lists' ids to the workflow association).</summary>
+            public Guid Id => spList.ID;
+        }
+
+        extension(SPListItem spItem)
+        {
+            /// <summary>The item's list (.50 enumerates the workflows of the item's list).</summary>
+            public SPList List => spItem.ParentList;
+            /// <summary>The folder the item is in (.61 recreates it at the destination).</summary>
+            public SPFolder Folder => spItem.ParentFolder;
+        }
+
+        extension(Pelvera.SharePoint.Remoting.SiteManagement.Template template)
+        {
+            /// <summary>The site template's code (.23 maps the task's template codes through it): its Name, as CreateSite takes it.</summary>
+            public string webTemplateId => template.Name;
         }
 
         public static SPField Field(this SPFieldCollection fields, string internalName) => fields[internalName];

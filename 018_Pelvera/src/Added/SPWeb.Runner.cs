@@ -1,10 +1,12 @@
 // More of the program's web, version and connection model (part 032's SPWeb, SPList, SPVersionFamily, HttpRequestManager)
 // and of the client library's credentials, under the names the main version's TaskRunnerCore partials read them by:
 // missing from the first commit. Each member hands on to what 032's classes (or the client library stand-in) already do.
-// Callers: TaskRunnerCore.cs (GetWebManager, GetWebById), .3 (GetLibraryRootFolderName), .4 (SourceWeb,
-// SourceSiteCollection, SourceSite, Version), .12 (SpVersion), .16 (implicitMajorVersion), .37 (GetUserProperties),
-// .44 (CreateSPOSubSite), .54 (GetTargetAdminURL), .56 (GetObjectResolver, GetObject), .52 (GetURL,
-// GetDestinationUser), .46 (VersionFamily, CreateContentTypeHierarchy), .50 (GetListByTitle).
+// Callers: TaskRunnerCore.cs (GetWebManager, GetWebById), .2 (LoadWebDetails), .3 (GetLibraryRootFolderName), .4
+// (SourceWeb, SourceSiteCollection, SourceSite, Version), .9 (SPFileCollection.Url), .12 (SpVersion), .16
+// (implicitMajorVersion), .18 (SetAlert), .22 (GetSPList), .25 (GetAbsPathSegments), .37 (GetUserProperties), .38
+// (GetUserIDOf), .44 (CreateSPOSubSite), .46 (VersionFamily, CreateContentTypeHierarchy), .50 (GetListByTitle), .52
+// (GetURL, GetDestinationUser), .53 (GetSharePointVersion, MajorVersion), .54 (GetTargetAdminURL), .56
+// (GetObjectResolver, GetObject), .Export (GetVersion).
 using System;
 using System.Collections.Generic;
 using System.Net;
@@ -39,6 +41,24 @@ namespace Pelvera.XPlica.Exporting
             public int implicitMajorVersion => MajorVersionOf(family);
         }
 
+        extension(SPVersion version)
+        {
+            /// <summary>The server's family, as .53 compares GetSharePointVersion().MajorVersion with a family.</summary>
+            public SPVersionFamily MajorVersion => version.Family;
+        }
+
+        /// <summary>The server's family, as .Export compares GetServerInfo().GetVersion() with 2 (2010).</summary>
+        public static SPVersionFamily GetVersion(this SPVersion version) => version.Family;
+
+        /// <summary>The server version of the list's web (.53).</summary>
+        public static SPVersion GetSharePointVersion(this IXPlicaList list) => list.List.ParentWeb.Version;
+
+        extension(SPFileCollection files)
+        {
+            /// <summary>The URL of the folder the files are in (.9: the source list's root folder).</summary>
+            public string Url => files.Folder?.Url ?? string.Empty;
+        }
+
         private static int MajorVersionOf(SPVersionFamily family)
         {
             switch (family)
@@ -52,6 +72,10 @@ namespace Pelvera.XPlica.Exporting
                 default: return 0;
             }
         }
+
+        /// <summary>The non-empty segments of the URL's path (.25 copies the quick launch setting only below the top web).</summary>
+        public static IEnumerable<string> GetAbsPathSegments(this string url)
+            => new Uri(url).AbsolutePath.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
 
         /// <summary>
         /// The server family a client context's credentials sign in to: online credentials reach the online service; any
@@ -119,6 +143,9 @@ namespace Pelvera.XPlica.Exporting
 
         public static string GetURL(this SPWeb web) => web.Url;
 
+        /// <summary>The portal area the web stands for (.2 walks a 2007 source's areas from it; null for a plain web).</summary>
+        public static Area LoadWebDetails(this SPWeb web) => web.AssociatedArea;
+
         /// <summary>The web's server family (.46 picks how content types are created by it).</summary>
         public static SPVersionFamily VersionFamily(this SPWeb web) => web.Version.Family;
 
@@ -131,6 +158,68 @@ namespace Pelvera.XPlica.Exporting
 
         /// <summary>The destination user's id for a source logon name, with its logon name in loginName (032's QueryUserID).</summary>
         public static string GetDestinationUser(this SPWeb web, string value, UserIDQueryType queryType, ref string loginName) => web.QueryUserID(value, queryType, ref loginName);
+
+        /// <summary>The user's id on the web by name or login (032's QueryUserID); empty, with the reason in exceptionMessage, when it fails.</summary>
+        public static string GetUserIDOf(this SPWeb web, string value, UserIDQueryType queryType, out string exceptionMessage)
+        {
+            exceptionMessage = string.Empty;
+            try
+            {
+                string loginName = string.Empty;
+                return web.QueryUserID(value, queryType, ref loginName) ?? string.Empty;
+            }
+            catch (Exception ex)
+            {
+                exceptionMessage = ex.Message;
+                return string.Empty;
+            }
+        }
+
+        /// <summary>
+        /// Creates a source alert for the user on the web's list (.18) through the program's server service (its
+        /// CreateAlerts operation, as the other alert steps do); returns the service's error text, empty when it was created.
+        /// </summary>
+        public static string SetAlert(this SPWeb web, Guid listId, int itemId, string title, int alertType, int eventType, int deliveryChannel,
+            string alertTemplate, int alertFrequency, string filter, string alertTime, bool alwaysNotify, int userId)
+        {
+            try
+            {
+                SPList list = web.Lists[listId];
+                AlertDetail alert = new AlertDetail
+                {
+                    Title = title,
+                    UserName = web.QueryUserName(userId.ToString(System.Globalization.CultureInfo.InvariantCulture)),
+                    ListName = list != null ? list.Title : string.Empty,
+                    ItemID = itemId,
+                    AlertTemplate = alertTemplate,
+                    AlertTime = alertTime,
+                    AlertFrequency = alertFrequency,
+                    AlertType = alertType,
+                    EventType = eventType,
+                    DeliveryChannel = deliveryChannel,
+                    AlwaysNotify = alwaysNotify,
+                    Filter = filter
+                };
+                using (SOM.SPMetadataRemoteUpdater updater = new SOM.SPMetadataRemoteUpdater(web.Url, web.Title, web.RequestManager, web.Version))
+                {
+                    string logMessage;
+                    string[] status;
+                    string[] errors = updater.CreateAlerts(new[] { alert }, out logMessage, out status);
+                    return errors != null ? string.Join(Environment.NewLine, errors) : string.Empty;
+                }
+            }
+            catch (Exception ex)
+            {
+                return ex.Message;
+            }
+        }
+
+        /// <summary>The web's list that holds the URL (032's GetList; null when no list of the web holds it), as .22 opens the destination folder's list.</summary>
+        public static IXPlicaList GetSPList(this SPWeb web, string url)
+        {
+            SPList list = web.GetList(url);
+            return list != null ? new IXPlicaList(list) : null;
+        }
 
         /// <summary>The object a URL names on the server and its kind (032's GetRemoteObject).</summary>
         public static object GetObject(this SPWeb web, string url, ref RemoteObjectType objectType) => web.GetRemoteObject(url, ref objectType);

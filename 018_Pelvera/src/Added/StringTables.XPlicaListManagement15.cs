@@ -6,7 +6,13 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement15
 {
     internal static class CoreResources
     {
-        public const string MessageResourceStrings = nameof(MessageResourceStrings);
+        // The message table TaskRunnerCore.56 reads as CoreResources.MessageResourceStrings.X.
+        internal static class MessageResourceStrings
+        {
+            public const string ErrorStatus = nameof(ErrorStatus);
+            public const string ChoiceFieldCreatingErrorTracingKey = nameof(ChoiceFieldCreatingErrorTracingKey);
+            public const string ExternalMetadataLibraryMetadata = nameof(ExternalMetadataLibraryMetadata);
+        }
     }
 
     internal static class ListStrings

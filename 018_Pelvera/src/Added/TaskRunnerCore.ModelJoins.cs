@@ -1,7 +1,8 @@
 // TaskRunnerCore's steps in the form their callers hand them the program's web (032's SPWeb) where the step is written
 // over the client library's web of the same site: missing from the first commit. PrepareExport (.54) is called with the
 // destination web by .17 and .18, AssociateWorkflows (.47) with the destination list's web by .18; neither step reads
-// more of the web than the client context it opens, so each hands on with the same site's client web.
+// more of the web than the client context it opens, so each hands on with the same site's client web. UpdateNavigationLink
+// (.52, over the two webs) is called by .30 with the source and destination lists: it hands on with their webs.
 #if MAIN_TASKRUNNERCORE
 using System.Collections.Generic;
 
@@ -17,6 +18,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         string AssociateWorkflows(List<WorkflowDetails> details, SPWeb targetWeb)
         {
             return AssociateWorkflows(details, targetWeb.ToClientWeb());
+        }
+
+        public void UpdateNavigationLink(IXPlicaList sourceList, IXPlicaList targetList, string sourceUrl, string targetUrl)
+        {
+            UpdateNavigationLink(sourceList.ParentWeb, targetList.ParentWeb, sourceUrl, targetUrl);
         }
     }
 }

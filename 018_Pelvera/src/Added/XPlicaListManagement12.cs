@@ -217,6 +217,21 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         public string PropertyFieldKey;
         [XmlElement]
         public string EncodedPropertyFieldKey;
+        // The record's secondary fields and values (036's SecondaryBdcValues; .19 sets each on the matching BDC field).
+        [XmlArray("SecondaryBdcValues"), XmlArrayItem("BdcValue")]
+        public System.Collections.Generic.List<SecondaryBdcDetails> SecondaryBdcValues = new System.Collections.Generic.List<SecondaryBdcDetails>();
+    }
+
+    // A secondary field of a business data record and its value, as the 036 service returns them.
+    [Serializable]
+    [XmlType(TypeName = "SecondaryBdcDetails",
+        Namespace = "http://schemas.microsoft.com/sharepoint/soap/")]
+    public class SecondaryBdcDetails
+    {
+        [XmlElement]
+        public string SecondaryBdcFieldName;
+        [XmlElement]
+        public string SecondaryBdcFieldValue;
     }
 
     [Serializable]

@@ -324,5 +324,8 @@ namespace Pelvera.XPlica.Exporting.Properties
         internal static string XPLICA_UPLOAD_VALUES_UNRESOLVED_USERS => ResourceManager.GetString(nameof(XPLICA_UPLOAD_VALUES_UNRESOLVED_USERS), Culture);
         internal static string XPLICA_WARNING_MIG => ResourceManager.GetString(nameof(XPLICA_WARNING_MIG), Culture);
         internal static string XSSIGenaration => ResourceManager.GetString(nameof(XSSIGenaration), Culture);
+        internal static string ENTITY_METHOD_TO_DMS => ResourceManager.GetString(nameof(ENTITY_METHOD_TO_DMS), Culture);
+        internal static string METHOD_ADDSTANDARDQUERYFORALL => ResourceManager.GetString(nameof(METHOD_ADDSTANDARDQUERYFORALL), Culture);
+        internal static string METHOD_ADDSTANDARDQUERYFORITEM => ResourceManager.GetString(nameof(METHOD_ADDSTANDARDQUERYFORITEM), Culture);
     }
 }

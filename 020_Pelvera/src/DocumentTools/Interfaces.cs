@@ -83,7 +83,11 @@ namespace Pelvera.DocKIT.Controls
         FromCustomProperty,
         FromSummaryProperty,
         UseFunction,
-        UsePlainText
+        UsePlainText,
+        // The other version's mapping choices that no member above stands for: overwrite the item's value, or
+        // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
+        Overwrite,
+        Preserve
     }
     public enum CheckInCommentOptions
     {
@@ -93,7 +97,11 @@ namespace Pelvera.DocKIT.Controls
         UseFunction,
         // A comment from the file's custom or summary document properties (the importer's runner, 010 TaskRunner.3).
         FromCustomProperty,
-        FromSummaryProperty
+        FromSummaryProperty,
+        // The other version's mapping choices that no member above stands for: overwrite the item's value, or
+        // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
+        Overwrite,
+        Preserve
     }
     
     public enum ContentApprovalStatusOptions
@@ -112,12 +120,19 @@ namespace Pelvera.DocKIT.Controls
         // runner, 010 TaskRunner.3, ReviewApprovalSettings).
         FromSummaryProperty,
         UseFunction,
-        UseSpecifiedValue
+        UseSpecifiedValue,
+        // The other version's mapping choices that no member above stands for: overwrite the item's value, or
+        // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
+        Overwrite,
+        Preserve
     }
     /// <summary>
     /// Options for choosing a content type for each item.
     /// </summary>
-    public enum ContentTypeOptions { UseDefault, Specified, FromCustomProperty, FromMetadata, Usefunction, }
+    public enum ContentTypeOptions { UseDefault, Specified, FromCustomProperty, FromMetadata, Usefunction,
+        // The other version's mapping choices that no member above stands for: overwrite the item's value, or
+        // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
+        Overwrite, Preserve }
     public enum NameOptions
     {
         UseDefault,
@@ -126,7 +141,11 @@ namespace Pelvera.DocKIT.Controls
         Usefunction,
         // A name from the file's (folder's) custom or summary document properties (the importer's runner, 010 TaskRunner.12, 13).
         FromCustomProperty,
-        FromSummaryProperty
+        FromSummaryProperty,
+        // The other version's mapping choices that no member above stands for: overwrite the item's value, or
+        // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
+        Overwrite,
+        Preserve
     }
 
     /// <summary>
@@ -144,7 +163,11 @@ namespace Pelvera.DocKIT.Controls
         CustomProperty = 3,
         UseValueInLastVersion = 7,
         // A date given by a formula (the importer's runner, 010 TaskRunner.4 and ReviewApprovalSettings).
-        UseFunction = 8
+        UseFunction = 8,
+        // The other version's mapping choices that no member above stands for: overwrite the item's value, or
+        // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
+        Overwrite = 9,
+        Preserve = 10
     }
     /// <summary>
     /// Numbers are set by hand and do not follow declaration order; new members need unused
@@ -161,7 +184,11 @@ namespace Pelvera.DocKIT.Controls
         CustomProperty = 3,
         SummaryProperty = 5,
         UseValueInLastVersion = 8,
-        UseMapping = 9
+        UseMapping = 9,
+        // The other version's mapping choices that no member above stands for: overwrite the item's value, or
+        // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
+        Overwrite = 10,
+        Preserve = 11
     }
     public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value }
 }

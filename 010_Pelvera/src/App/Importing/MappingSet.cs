@@ -1800,7 +1800,7 @@ namespace App.Importing
             {
                 // Each block checks mappingSettings again, so a null settings object leaves SG0O7
                 // empty instead of throwing.
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FileCreatedDateOptions == Pelvera.DocKIT.Controls.SystemDateUpdateOptions.NewColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FileCreatedDateOptions == Pelvera.DocKIT.Controls.SystemDateUpdateOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
@@ -1816,7 +1816,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FileModifiedDateOptions == Pelvera.DocKIT.Controls.SystemDateUpdateOptions.NewColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FileModifiedDateOptions == Pelvera.DocKIT.Controls.SystemDateUpdateOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
@@ -1832,7 +1832,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderCreatedDateOptions == Pelvera.DocKIT.Controls.SystemDateUpdateOptions.NewColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderCreatedDateOptions == Pelvera.DocKIT.Controls.SystemDateUpdateOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
@@ -1848,7 +1848,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderModifiedDateOptions == Pelvera.DocKIT.Controls.SystemDateUpdateOptions.NewColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderModifiedDateOptions == Pelvera.DocKIT.Controls.SystemDateUpdateOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
@@ -1864,7 +1864,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderCreatedByOptions == Pelvera.DocKIT.Controls.SystemUserUpdateOptions.NewColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderCreatedByOptions == Pelvera.DocKIT.Controls.SystemUserUpdateOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
@@ -1880,7 +1880,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderModifiedByOptions == Pelvera.DocKIT.Controls.SystemUserUpdateOptions.NewColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderModifiedByOptions == Pelvera.DocKIT.Controls.SystemUserUpdateOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
@@ -1896,7 +1896,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FileCreatedByOptions == Pelvera.DocKIT.Controls.SystemUserUpdateOptions.NewColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FileCreatedByOptions == Pelvera.DocKIT.Controls.SystemUserUpdateOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
@@ -1912,7 +1912,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FileModifiedByOptions == Pelvera.DocKIT.Controls.SystemUserUpdateOptions.NewColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FileModifiedByOptions == Pelvera.DocKIT.Controls.SystemUserUpdateOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
@@ -1928,7 +1928,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FileContentTypeOption == Pelvera.DocKIT.Controls.ContentTypeOptions.OtherContentType)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FileContentTypeOption == Pelvera.DocKIT.Controls.ContentTypeOptions.FromMetadata)
                 {
                     foreach (
                         CacheKey
@@ -1944,7 +1944,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderContentTypeOption == Pelvera.DocKIT.Controls.ContentTypeOptions.OtherContentType)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderContentTypeOption == Pelvera.DocKIT.Controls.ContentTypeOptions.FromMetadata)
                 {
                     foreach (
                         CacheKey
@@ -1962,7 +1962,7 @@ namespace App.Importing
 
                 // Either the status column name or the comment column name marks a field. The else
                 // keeps one field from being added twice within this block.
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FileContentApprovalStatus == Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.OtherColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FileContentApprovalStatus == Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey
@@ -1985,7 +1985,7 @@ namespace App.Importing
                     }
                 }
 
-                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderContentApprovalStatus == Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.OtherColumn)
+                if (mappingSettings != null && mappingSettings.MetadataSettings.FolderContentApprovalStatus == Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.MetadataFileColumn)
                 {
                     foreach (
                         CacheKey

@@ -109,7 +109,7 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
         // This check runs before QcuuO is set or the row is read, so a false result leaves QcuuO
         // unchanged.
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems;
+            return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
         }
         else {
             // QcuuO is a single field shared by all accessors. Each accessor overwrites it just
@@ -118,7 +118,7 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
             // The cell is compared with the DBNull singleton. A stored default is kept as DBNull,
             // so this branch also covers a value that was explicitly set to AllItems.
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems;
+                return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
             }
             else {
                 return (Pelvera.DocKIT.Controls.ContentTypeOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -134,7 +134,7 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
         // to AllItems leaves the cell DBNull, and the getter then returns AllItems. If the default
         // ever changes, the two getter returns and this comparison must change together. Otherwise
         // setting the old default stores DBNull and reads back as the new one.
-        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -173,12 +173,12 @@ public string ContentTypeName {
 public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems;
+            return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
         }
         else {
             QcuuO=Resources.Messages.czl();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems;
+                return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
             }
             else {
                 return (Pelvera.DocKIT.Controls.ContentTypeOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -188,7 +188,7 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czl();
-        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.AllItems) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -223,12 +223,12 @@ public string ParentContentTypeName {
 public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems;
+            return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
         }
         else {
             QcuuO=Resources.Messages.czj();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems;
+                return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -238,7 +238,7 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czj();
-        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -292,12 +292,12 @@ public string ApprovalReviewer {
 public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalStatus {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems;
+            return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
         }
         else {
             QcuuO=Resources.Messages.czg();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems;
+                return Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.ContentApprovalStatusOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -307,7 +307,7 @@ public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions SecondaryApprovalSta
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czg();
-        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.AllItems) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -394,12 +394,12 @@ public bool IsContentTypeHidden {
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
             QcuuO=Resources.Messages.czc();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -409,7 +409,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czc();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -472,12 +472,12 @@ public bool IsCreatedDateLocked {
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
             QcuuO=Resources.Messages.cyz();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -487,7 +487,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyz();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -545,12 +545,12 @@ public bool IsModifiedDateLocked {
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedByUpdate {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
             QcuuO=Resources.Messages.cyw();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -560,7 +560,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedByUpdate {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyw();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -617,12 +617,12 @@ public bool IsModifiedByLocked {
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedByUpdate {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+            return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
         }
         else {
             QcuuO=Resources.Messages.cyt();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate;
+                return Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.SystemDateUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -632,7 +632,7 @@ public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedByUpdate {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyt();
-        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemDateUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -746,12 +746,12 @@ public bool IsDocumentNumberLocked {
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
             QcuuO=Resources.Messages.cyo();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -761,7 +761,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyo();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -821,12 +821,12 @@ public bool IsRetentionLocked {
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions ExpirationUpdate {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
             QcuuO=Resources.Messages.cyl();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -836,7 +836,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions ExpirationUpdate {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyl();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -893,12 +893,12 @@ public bool IsExpirationLocked {
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions StatusUpdate {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
             QcuuO=Resources.Messages.cyi();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -908,7 +908,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions StatusUpdate {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyi();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }
@@ -966,12 +966,12 @@ public bool IsStatusLocked {
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
     get {
         if (__n454c6f140f66666ed64a6c90()==false) {
-            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+            return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
         }
         else {
             QcuuO=Resources.Messages.cyf();
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
-                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate;
+                return Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None;
             }
             else {
                 return (Pelvera.DocKIT.Controls.SystemUserUpdateOptions)__nbfcebf0c7665626a77e0be88[QcuuO];
@@ -981,7 +981,7 @@ public Pelvera.DocKIT.Controls.SystemUserUpdateOptions OwnerUpdate {
     set {
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.cyf();
-        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
+        if (value==Pelvera.DocKIT.Controls.SystemUserUpdateOptions.None) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
         else
         __nbfcebf0c7665626a77e0be88[QcuuO]=value;
         }

@@ -1080,8 +1080,8 @@ namespace App.Models
                     settings.AlternateFolderCreatedBy = alternateCreatedBy;
                     // The type is Default only when the alternate value equals Messages.cor()
                     // exactly. Any other text counts as Custom.
-                    settings.AlternateFileCreatedByType = settings.AlternateFileCreatedBy == Messages.cor() ? AlternatevlaueType.Default : AlternatevlaueType.Custom;
-                    settings.AlternateFolderCreatedByType = settings.AlternateFolderCreatedBy == Messages.cor() ? AlternatevlaueType.Default : AlternatevlaueType.Custom;
+                    settings.AlternateFileCreatedByType = settings.AlternateFileCreatedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
+                    settings.AlternateFolderCreatedByType = settings.AlternateFolderCreatedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                 }
                 DataRow modifiedByRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.coy());
                 string modifiedByColumn, alternateModifiedBy;
@@ -1099,8 +1099,8 @@ namespace App.Models
                     settings.ImportFolderModifiedBy = !string.IsNullOrEmpty(modifiedByColumn);
                     settings.AlternateFileModifiedBy = alternateModifiedBy;
                     settings.AlternateFolderModifiedBy = alternateModifiedBy;
-                    settings.AlternateFileModifiedByType = settings.AlternateFileModifiedBy == Messages.cor() ? AlternatevlaueType.Default : AlternatevlaueType.Custom;
-                    settings.AlternateFolderModifiedByType = settings.AlternateFolderModifiedBy == Messages.cor() ? AlternatevlaueType.Default : AlternatevlaueType.Custom;
+                    settings.AlternateFileModifiedByType = settings.AlternateFileModifiedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
+                    settings.AlternateFolderModifiedByType = settings.AlternateFolderModifiedBy == Messages.cor() ? AlternatevlaueType.SharePointDefault : AlternatevlaueType.Specified;
                 }
                 DataRow fileContentTypeRow = SourceSettings.FieldMappings.ZRm4lZ(Messages.cre());
                 string fileContentTypeColumn;
@@ -1234,66 +1234,66 @@ namespace App.Models
             {
                 if (optionType == 0)
                 {
-                    if (optionText == Messages.bed()) option = MetadataNameOptions.NoChange;
-                    else if (optionText == Messages.bee()) option = MetadataNameOptions.Custom;
+                    if (optionText == Messages.bed()) option = MetadataNameOptions.UseDefault;
+                    else if (optionText == Messages.bee()) option = MetadataNameOptions.Usefunction;
                     else if (optionText == Messages.beg()) option = MetadataNameOptions.Overwrite;
                     else if (optionText == Messages.bec()) option = MetadataNameOptions.Preserve;
-                    else if (optionText == Messages.byg()) option = MetadataNameOptions.SourceColumn;
-                    else if (optionText == Messages.bef()) option = MetadataNameOptions.DefaultValue;
+                    else if (optionText == Messages.byg()) option = MetadataNameOptions.FromMetadata;
+                    else if (optionText == Messages.bef()) option = MetadataNameOptions.Specified;
                 }
                 else if (optionType == 1)
                 {
-                    if (optionText == Messages.bed()) option = MetadataSystemDateUpdateOptions.NoChange;
-                    else if (optionText == Messages.bee()) option = MetadataSystemDateUpdateOptions.Custom;
+                    if (optionText == Messages.bed()) option = MetadataSystemDateUpdateOptions.None;
+                    else if (optionText == Messages.bee()) option = MetadataSystemDateUpdateOptions.UseFunction;
                     else if (optionText == Messages.beg()) option = MetadataSystemDateUpdateOptions.Overwrite;
                     else if (optionText == Messages.bec()) option = MetadataSystemDateUpdateOptions.Preserve;
-                    else if (optionText == Messages.byg()) option = MetadataSystemDateUpdateOptions.SourceColumn;
-                    else if (optionText == Messages.bef()) option = MetadataSystemDateUpdateOptions.DefaultValue;
+                    else if (optionText == Messages.byg()) option = MetadataSystemDateUpdateOptions.MetadataFileColumn;
+                    else if (optionText == Messages.bef()) option = MetadataSystemDateUpdateOptions.UseSpecifiedValue;
                 }
                 else if (optionType == 2)
                 {
-                    if (optionText == Messages.bed()) option = MetadataSystemUserUpdateOptions.NoChange;
-                    else if (optionText == Messages.bee()) option = MetadataSystemUserUpdateOptions.Custom;
+                    if (optionText == Messages.bed()) option = MetadataSystemUserUpdateOptions.None;
+                    else if (optionText == Messages.bee()) option = MetadataSystemUserUpdateOptions.UseFunction;
                     else if (optionText == Messages.beg()) option = MetadataSystemUserUpdateOptions.Overwrite;
                     else if (optionText == Messages.bec()) option = MetadataSystemUserUpdateOptions.Preserve;
-                    else if (optionText == Messages.byg()) option = MetadataSystemUserUpdateOptions.SourceColumn;
-                    else if (optionText == Messages.bef()) option = MetadataSystemUserUpdateOptions.DefaultValue;
+                    else if (optionText == Messages.byg()) option = MetadataSystemUserUpdateOptions.MetadataFileColumn;
+                    else if (optionText == Messages.bef()) option = MetadataSystemUserUpdateOptions.UseSpecifiedValue;
                 }
                 else if (optionType == 3)
                 {
-                    if (optionText == Messages.bed()) option = MetadataContentTypeOptions.NoChange;
-                    else if (optionText == Messages.bee()) option = MetadataContentTypeOptions.Custom;
+                    if (optionText == Messages.bed()) option = MetadataContentTypeOptions.UseDefault;
+                    else if (optionText == Messages.bee()) option = MetadataContentTypeOptions.Usefunction;
                     else if (optionText == Messages.beg()) option = MetadataContentTypeOptions.Overwrite;
                     else if (optionText == Messages.bec()) option = MetadataContentTypeOptions.Preserve;
-                    else if (optionText == Messages.byg()) option = MetadataContentTypeOptions.SourceColumn;
-                    else if (optionText == Messages.bef()) option = MetadataContentTypeOptions.DefaultValue;
+                    else if (optionText == Messages.byg()) option = MetadataContentTypeOptions.FromMetadata;
+                    else if (optionText == Messages.bef()) option = MetadataContentTypeOptions.Specified;
                 }
                 else if (optionType == 4)
                 {
-                    if (optionText == Messages.bed()) option = MetadataCheckInCommentOptions.NoChange;
-                    else if (optionText == Messages.bee()) option = MetadataCheckInCommentOptions.Custom;
+                    if (optionText == Messages.bed()) option = MetadataCheckInCommentOptions.Default;
+                    else if (optionText == Messages.bee()) option = MetadataCheckInCommentOptions.UseFunction;
                     else if (optionText == Messages.beg()) option = MetadataCheckInCommentOptions.Overwrite;
                     else if (optionText == Messages.bec()) option = MetadataCheckInCommentOptions.Preserve;
-                    else if (optionText == Messages.byg()) option = MetadataCheckInCommentOptions.SourceColumn;
-                    else if (optionText == Messages.bef()) option = MetadataCheckInCommentOptions.DefaultValue;
+                    else if (optionText == Messages.byg()) option = MetadataCheckInCommentOptions.FromMetadata;
+                    else if (optionText == Messages.bef()) option = MetadataCheckInCommentOptions.Specified;
                 }
                 else if (optionType == 5)
                 {
-                    if (optionText == Messages.bed()) option = MetadataApproverCommentOptions.NoChange;
-                    else if (optionText == Messages.bee()) option = MetadataApproverCommentOptions.Custom;
+                    if (optionText == Messages.bed()) option = MetadataApproverCommentOptions.None;
+                    else if (optionText == Messages.bee()) option = MetadataApproverCommentOptions.UseFunction;
                     else if (optionText == Messages.beg()) option = MetadataApproverCommentOptions.Overwrite;
                     else if (optionText == Messages.bec()) option = MetadataApproverCommentOptions.Preserve;
-                    else if (optionText == Messages.byg()) option = MetadataApproverCommentOptions.SourceColumn;
-                    else if (optionText == Messages.bef()) option = MetadataApproverCommentOptions.DefaultValue;
+                    else if (optionText == Messages.byg()) option = MetadataApproverCommentOptions.MetadataFileColumn;
+                    else if (optionText == Messages.bef()) option = MetadataApproverCommentOptions.UseSpecifiedValue;
                 }
                 else if (optionType == 6)
                 {
-                    if (optionText == Messages.bed()) option = MetadataContentApprovalStatusOptions.NoChange;
-                    else if (optionText == Messages.bee()) option = MetadataContentApprovalStatusOptions.Custom;
+                    if (optionText == Messages.bed()) option = MetadataContentApprovalStatusOptions.DoNotUpdate;
+                    else if (optionText == Messages.bee()) option = MetadataContentApprovalStatusOptions.UseFunction;
                     else if (optionText == Messages.beg()) option = MetadataContentApprovalStatusOptions.Overwrite;
                     else if (optionText == Messages.bec()) option = MetadataContentApprovalStatusOptions.Preserve;
-                    else if (optionText == Messages.byg()) option = MetadataContentApprovalStatusOptions.SourceColumn;
-                    else if (optionText == Messages.bef()) option = MetadataContentApprovalStatusOptions.DefaultValue;
+                    else if (optionText == Messages.byg()) option = MetadataContentApprovalStatusOptions.MetadataFileColumn;
+                    else if (optionText == Messages.bef()) option = MetadataContentApprovalStatusOptions.UseSpecifiedValue;
                 }
             }
             catch (Exception ex)
@@ -1324,20 +1324,20 @@ namespace App.Models
                         // SourceColumn and DefaultValue both become byg. Reading byg back gives
                         // SourceColumn, unless BuildColumnMapping finds a default value and turns
                         // it into bef.
-                        case MetadataNameOptions.SourceColumn:
-                        case MetadataNameOptions.DefaultValue:
+                        case MetadataNameOptions.FromMetadata:
+                        case MetadataNameOptions.Specified:
                             text = Messages.byg();
                             break;
                         case MetadataNameOptions.Preserve:
                             text = Messages.bec();
                             break;
-                        case MetadataNameOptions.NoChange:
+                        case MetadataNameOptions.UseDefault:
                             text = Messages.bed();
                             break;
                         case MetadataNameOptions.Overwrite:
                             text = Messages.beg();
                             break;
-                        case MetadataNameOptions.Custom:
+                        case MetadataNameOptions.Usefunction:
                             text = Messages.bee();
                             break;
                     }
@@ -1346,20 +1346,20 @@ namespace App.Models
                 {
                     switch ((MetadataSystemDateUpdateOptions)option)
                     {
-                        case MetadataSystemDateUpdateOptions.SourceColumn:
-                        case MetadataSystemDateUpdateOptions.DefaultValue:
+                        case MetadataSystemDateUpdateOptions.MetadataFileColumn:
+                        case MetadataSystemDateUpdateOptions.UseSpecifiedValue:
                             text = Messages.byg();
                             break;
                         case MetadataSystemDateUpdateOptions.Preserve:
                             text = Messages.bec();
                             break;
-                        case MetadataSystemDateUpdateOptions.NoChange:
+                        case MetadataSystemDateUpdateOptions.None:
                             text = Messages.bed();
                             break;
                         case MetadataSystemDateUpdateOptions.Overwrite:
                             text = Messages.beg();
                             break;
-                        case MetadataSystemDateUpdateOptions.Custom:
+                        case MetadataSystemDateUpdateOptions.UseFunction:
                             text = Messages.bee();
                             break;
                     }
@@ -1368,20 +1368,20 @@ namespace App.Models
                 {
                     switch ((MetadataSystemUserUpdateOptions)option)
                     {
-                        case MetadataSystemUserUpdateOptions.SourceColumn:
-                        case MetadataSystemUserUpdateOptions.DefaultValue:
+                        case MetadataSystemUserUpdateOptions.MetadataFileColumn:
+                        case MetadataSystemUserUpdateOptions.UseSpecifiedValue:
                             text = Messages.byg();
                             break;
                         case MetadataSystemUserUpdateOptions.Preserve:
                             text = Messages.bec();
                             break;
-                        case MetadataSystemUserUpdateOptions.NoChange:
+                        case MetadataSystemUserUpdateOptions.None:
                             text = Messages.bed();
                             break;
                         case MetadataSystemUserUpdateOptions.Overwrite:
                             text = Messages.beg();
                             break;
-                        case MetadataSystemUserUpdateOptions.Custom:
+                        case MetadataSystemUserUpdateOptions.UseFunction:
                             text = Messages.bee();
                             break;
                     }
@@ -1390,20 +1390,20 @@ namespace App.Models
                 {
                     switch ((MetadataContentTypeOptions)option)
                     {
-                        case MetadataContentTypeOptions.SourceColumn:
-                        case MetadataContentTypeOptions.DefaultValue:
+                        case MetadataContentTypeOptions.FromMetadata:
+                        case MetadataContentTypeOptions.Specified:
                             text = Messages.byg();
                             break;
                         case MetadataContentTypeOptions.Preserve:
                             text = Messages.bec();
                             break;
-                        case MetadataContentTypeOptions.NoChange:
+                        case MetadataContentTypeOptions.UseDefault:
                             text = Messages.bed();
                             break;
                         case MetadataContentTypeOptions.Overwrite:
                             text = Messages.beg();
                             break;
-                        case MetadataContentTypeOptions.Custom:
+                        case MetadataContentTypeOptions.Usefunction:
                             text = Messages.bee();
                             break;
                     }
@@ -1412,20 +1412,20 @@ namespace App.Models
                 {
                     switch ((MetadataCheckInCommentOptions)option)
                     {
-                        case MetadataCheckInCommentOptions.SourceColumn:
-                        case MetadataCheckInCommentOptions.DefaultValue:
+                        case MetadataCheckInCommentOptions.FromMetadata:
+                        case MetadataCheckInCommentOptions.Specified:
                             text = Messages.byg();
                             break;
                         case MetadataCheckInCommentOptions.Preserve:
                             text = Messages.bec();
                             break;
-                        case MetadataCheckInCommentOptions.NoChange:
+                        case MetadataCheckInCommentOptions.Default:
                             text = Messages.bed();
                             break;
                         case MetadataCheckInCommentOptions.Overwrite:
                             text = Messages.beg();
                             break;
-                        case MetadataCheckInCommentOptions.Custom:
+                        case MetadataCheckInCommentOptions.UseFunction:
                             text = Messages.bee();
                             break;
                     }
@@ -1434,20 +1434,20 @@ namespace App.Models
                 {
                     switch ((MetadataApproverCommentOptions)option)
                     {
-                        case MetadataApproverCommentOptions.SourceColumn:
-                        case MetadataApproverCommentOptions.DefaultValue:
+                        case MetadataApproverCommentOptions.MetadataFileColumn:
+                        case MetadataApproverCommentOptions.UseSpecifiedValue:
                             text = Messages.byg();
                             break;
                         case MetadataApproverCommentOptions.Preserve:
                             text = Messages.bec();
                             break;
-                        case MetadataApproverCommentOptions.NoChange:
+                        case MetadataApproverCommentOptions.None:
                             text = Messages.bed();
                             break;
                         case MetadataApproverCommentOptions.Overwrite:
                             text = Messages.beg();
                             break;
-                        case MetadataApproverCommentOptions.Custom:
+                        case MetadataApproverCommentOptions.UseFunction:
                             text = Messages.bee();
                             break;
                     }

@@ -331,7 +331,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // logged as a cancelled error and counted, but processing continues.
                     if (destinationItem.IsLibraryFile())
                     {
-                        ((Pelvera.Common.OM.LibraryFileModel)destinationItem).ResetStatus();
+                        ((SPObject)destinationItem).ResetStatus();
                     }
                     else
                     {
@@ -357,7 +357,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     if (destinationItem != null)
                     {
                         // Always reset status
-                        ((Pelvera.Common.OM.LibraryFileModel)destinationItem).ResetStatus();
+                        ((SPObject)destinationItem).ResetStatus();
                     }
 
                     // 6.9.10.2: Fixed File category not equal to 2

@@ -62,7 +62,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         // On SP2007 sources, CAML folder filtering is only kept for base template 101. Every other
         // list gets no query and is marked unsatisfied.
-        if (this._sourceList.Server.SPVersion.SPVersionFamily == SPVersionFamily.SP2007 && this._sourceList.BaseTemplate != 101)
+        if (this._sourceList.Server.SPVersion == SPVersionFamily.SP2007 && this._sourceList.BaseTemplate != 101)
         {
           _exportQuery = string.Empty;
           _CAMLFolderConditionSatisfied = false;
@@ -123,7 +123,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
       // Unlike folders, a single item rule forces "migrate if satisfied" only when the source is
       // not SP2007.
-      if (_taskSettings.ItemMetadataRules.Count == 1 && this._sourceList.Server.SPVersion.SPVersionFamily != SPVersionFamily.SP2007)
+      if (_taskSettings.ItemMetadataRules.Count == 1 && this._sourceList.Server.SPVersion != SPVersionFamily.SP2007)
       {
         _taskSettings.ItemRuleSettings.MigrateIfRuleSatisfied = true;
       }
@@ -140,7 +140,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         // On SP2007 sources other than base template 101, both item and folder CAML filtering are
         // switched off. The folder flag is reset as well.
-        if (this._sourceList.Server.SPVersion.SPVersionFamily == SPVersionFamily.SP2007 && this._sourceList.BaseTemplate != 101)
+        if (this._sourceList.Server.SPVersion == SPVersionFamily.SP2007 && this._sourceList.BaseTemplate != 101)
         {
           _exportQuery = string.Empty;
           _CAMLItemConditionSatisfied = false;
@@ -156,7 +156,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         // Keeping item IDs is only attempted when the destination major version is above 15 and
         // the source version family is at least 2. Other cases use the plain item export.
-        if (_taskSettings.ListOption.RetainListItemID && this._destinationList.Server.SPVersion.implicitMajorVersion > 15 && (int)this._sourceList.Server.SPVersion.SPVersionFamily >= 2)
+        if (_taskSettings.ListOption.RetainListItemID && this._destinationList.Server.SPVersion.implicitMajorVersion > 15 && (int)this._sourceList.Server.SPVersion >= 2)
         {
           // Without an x64 updater that can set system metadata, base template 100 lists are
           // exported through CAML instead.

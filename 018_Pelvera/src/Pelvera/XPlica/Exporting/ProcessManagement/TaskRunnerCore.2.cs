@@ -41,7 +41,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				// (including those for sub-sites) starts with empty collections. Nothing gathered
 				// for the previous web leaks into this one.
 				_isWebCreated = isWebCreated;
-				_listWithLookupColumns = new Dictionary<XPlicaListManagement1.ListData, XPlicaListManagement1.ListData>();
+				_listWithLookupColumns = new Dictionary<IXPlicaList, SPField>();
 				_processedLookuplists = new List<string>();
 				_webPartDetails = new List<WebPartManager>();
 				_formPageWebparts = new List<WebPartManager>();
@@ -1745,7 +1745,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     //Since the recent edit is migration content pertaining to the pages, OOB techniques of checkcin and check out is used.
                                     try
                                     {
-                                        ((ListManagement) destFile).ResetStatus();
+                                        ((SPObject) destFile).ResetStatus();
                                         if (destFile.IsNeedToCheckOutPage())
                                         {
                                             // An overwrite check-in with an empty comment releases

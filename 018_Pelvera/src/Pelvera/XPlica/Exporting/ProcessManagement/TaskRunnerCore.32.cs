@@ -330,7 +330,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // Only 2007 destinations with web service access take this path. The leaf name is
                 // set first so that every branch below writes the folder name along with the other
                 // fields.
-                if (this.IsRomWSAccessible && this._destinationList.ParentWeb.Version.MajorComponent == SharePoint.Remoting.SPVersionFamily.MOSS2007)
+                if (this.IsRomWSAccessible && this._destinationList.ParentWeb.Version.Family == SharePoint.Remoting.SPVersionFamily.MOSS2007)
                 {
                     item.SetProperty(ConstantsSP.StrLeaf, _fileName);
                     if (item.IsCreatedFromDocumentSet())

@@ -208,7 +208,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // Values are normalized through the field only when the source
                                 // server version is 1 or lower. Otherwise the raw string is passed
                                 // through unchanged.
-                                if ((int)_sourceList.Context.ServerInfo.Version <= 1)
+                                if ((int)_sourceList.ParentWeb.Version.Family <= 1)
                                 {
                                     columnValue = field.NormalizeValue(destColumn.ColumnValue.ToString());
                                 }

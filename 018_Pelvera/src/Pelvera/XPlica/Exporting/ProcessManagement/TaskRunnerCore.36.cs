@@ -14,6 +14,7 @@ using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Exporting.DataManagement;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
 using ListItemCollection = Microsoft.SharePoint.Client.ListItemCollection;
+using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -155,7 +155,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (Exception ex)
             {
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(Pelvera.XPlica.Exporting.Resources.ENTITY_METHOD_TO_DMS, Pelvera.XPlica.Exporting.Resources.METHOD_ADDSTANDARDQUERYFORALL, ex.Message);
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(Pelvera.XPlica.Exporting.Properties.Resources.ENTITY_METHOD_TO_DMS, Pelvera.XPlica.Exporting.Properties.Resources.METHOD_ADDSTANDARDQUERYFORALL, ex.Message);
             }
         }
 
@@ -225,7 +225,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (Exception ex)
             {
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(Pelvera.XPlica.Exporting.Resources.ENTITY_METHOD_TO_DMS, Pelvera.XPlica.Exporting.Resources.METHOD_ADDSTANDARDQUERYFORITEM, ex.Message);
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(Pelvera.XPlica.Exporting.Properties.Resources.ENTITY_METHOD_TO_DMS, Pelvera.XPlica.Exporting.Properties.Resources.METHOD_ADDSTANDARDQUERYFORITEM, ex.Message);
             }
         }
     }

@@ -623,7 +623,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             // The updater receives the update option as its enum
                                             // name, together with the collected role names, which
                                             // may include duplicates.
-                                            _x64updater.AssignPermissionsToListItem(_targetItem.ID, int.Parse(UserId),
+                                            _x64updater.AssignPermissionsToListItem(_targetItem.AbsoluteUrl, int.Parse(UserId),
                                                 _taskSettings.PermissionSettings.migrateUserAndUserGroupsIfAvailable.ToString(), transformedRoles.ToArray());
                                         }
                                         else if (UserId == XPlicaConstants.skipChar)

@@ -52,7 +52,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             _workflowInstances = new Dictionary<Guid, List<AssociationRuleItem>>();
 
             // Dictionary instance to hold associated workflow identifier at site collection level meant for SP 2013.
-            _workflowInstances2013 = new Dictionary<Guid, List<string>>();
+            _workflowInstances2013 = new Dictionary<SPListItem, List<string>>();
 
             if (_taskType == STR_ListTask_Label ||
                     _taskType == STR_FileTask_Label ||

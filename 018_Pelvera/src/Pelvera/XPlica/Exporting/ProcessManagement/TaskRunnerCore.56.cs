@@ -458,12 +458,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     try
                     {
                     _copylibraryMetadataTable = new Dictionary<string, LibraryMetadataColumn>();
-                    foreach (KeyValuePair<XPlicaField,LibraryMetadataColumn> _metadata in _listCache.SourceLibraryMetadataColumns)
+                    foreach (KeyValuePair<MetadataField,LibraryMetadataColumn> _metadata in _listCache.SourceLibraryMetadataColumns)
                     {
                         // Keys are field titles. A duplicate title makes Add throw. The catch then
                         // logs the error, and the columns after the duplicate are left out of the
                         // table.
-                        _copylibraryMetadataTable.Add(_metadata.Key.GetTitle(),_metadata.Value);
+                        _copylibraryMetadataTable.Add(((XPlicaField)_metadata.Key).GetTitle(),_metadata.Value);
                     }
                     
                 }

@@ -252,7 +252,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     return;
                 }
                 bool isItemAdded = true;
-                StorageEntity.SPListItem dataItem = null;
+                SPListItem dataItem = null;
                 try {
                     isItemAdded = true;
                     //TotalItem Count Calculation

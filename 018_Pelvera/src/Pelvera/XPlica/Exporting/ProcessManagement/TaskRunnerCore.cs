@@ -64,7 +64,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     
                     SPWeb web = _sourceArea.GetParentWeb().GetWebManager().GetWebById(info.GetWebUrl(), null, false);
 
-                    Area area = new Area(_sourceArea.GetParentWeb(), web, info);
+                    Area area = new Area(_sourceArea.GetParentWeb().RequestManager, web, info.AreaGuid, info.AreaName, info.AreaUrl);
 
                     // _isSubArea decides which pair of targets is used. The first constructor sets
                     // only the web targets and the second only _targetArea, so the flag has to
