@@ -53,6 +53,8 @@ namespace Pelvera.Windows.Application.Collections { }
 namespace Pelvera.Windows.Application.Collections.Mapping { }
 namespace Pelvera.Windows.Application.Collections.ObjectModel { }
 namespace Pelvera.Windows.Application.Comparer { }
+// SPFeatureReader.cs imports it.
+namespace Pelvera.Windows.Application.Common { }
 namespace Pelvera.Windows.Application.Composite { }
 namespace Pelvera.Windows.Application.Configuration { }
 namespace Pelvera.Windows.Application.Crypto { }

@@ -53,7 +53,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>The folder's values as the web services return them (their RPC names among them).</summary>
             public Hashtable ItemParams => folder.Properties;
             public Hashtable Metadata => folder.Properties;
-            public SPVersionFamily SPVersionFamily => folder.ParentWeb.RequestManager.VersionFamily;
+            /// <summary>The folder's values of its current version, as .22 hands them to FetchMetadata (its Hashtable of properties).</summary>
+            public Hashtable SPVersionFamily => folder.Properties;
             // The incremental modes' record of earlier runs: see ObjectMigrationStatus (SPListItem.Members.cs).
             public bool FromDateStatus => false;
             public DateTime FromDate => DateTime.MinValue;

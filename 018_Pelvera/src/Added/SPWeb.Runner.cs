@@ -1,7 +1,8 @@
 // More of the program's web, version and connection model (part 032's SPWeb, SPList, SPVersionFamily, HttpRequestManager)
 // and of the client library's credentials, under the names the main version's TaskRunnerCore partials read them by:
 // missing from the first commit. Each member hands on to what 032's classes (or the client library stand-in) already do.
-// Callers: TaskRunnerCore.cs (GetWebManager, GetWebById), .2 (LoadWebDetails), .3 (GetLibraryRootFolderName), .4
+// Callers: TaskRunnerCore.cs (GetWebManager, GetWebById), .2 (LoadWebDetails), .3 (GetLibraryRootFolderName,
+// GetStsGroupName), .44 (WebSkeleton), .4
 // (SourceWeb, SourceSiteCollection, SourceSite, Version), .9 (SPFileCollection.Url), .12 (SpVersion), .16
 // (implicitMajorVersion), .18 (SetAlert), .22 (GetSPList), .25 (GetAbsPathSegments), .37 (GetUserProperties), .38
 // (GetUserIDOf), .44 (CreateSPOSubSite), .46 (VersionFamily, CreateContentTypeHierarchy), .50 (GetListByTitle), .52
@@ -25,6 +26,8 @@ namespace Pelvera.XPlica.Exporting
             public SPWeb SourceSiteCollection => web.TopRoot ?? web;
             /// <summary>The web itself, as the site whose version .4 reads (SourceSiteCollection.SourceSite.SPVersion).</summary>
             public SPWeb SourceSite => web;
+            /// <summary>The web's structure as .44 compares source and destination (WebSkeleton: 032's Area): its portal area.</summary>
+            public Area WebSkeleton => web.AssociatedArea;
         }
 
         extension(SPList list)
@@ -142,6 +145,9 @@ namespace Pelvera.XPlica.Exporting
         }
 
         public static string GetURL(this SPWeb web) => web.Url;
+
+        /// <summary>The name the server-service client knows the web by (only for its log, .3): the web's title.</summary>
+        public static string GetStsGroupName(this SPWeb web) => web.Title;
 
         /// <summary>The portal area the web stands for (.2 walks a 2007 source's areas from it; null for a plain web).</summary>
         public static Area LoadWebDetails(this SPWeb web) => web.AssociatedArea;

@@ -76,8 +76,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             SuccessLargeListError = 1
         }
 
-        /// <summary>The results .61's folder and item handlers record a failed folder or item creation with.</summary>
-        internal static class ActionResult
+        /// <summary>The results .61's folder and item handlers record a failed folder or item creation with (ActionResult
+        /// is the runner's result property, which WebDetailsCache and the list caches set).</summary>
+        internal static class ActionResults
         {
             public const int ListCreationFailed = -1;
             public const int ListItemCreationFailed = -1;

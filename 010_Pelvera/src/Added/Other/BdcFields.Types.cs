@@ -72,7 +72,7 @@ namespace BdcFields
 namespace d
 {
     /// <summary>Resolves column values of a site (SiteContext's column mapper).</summary>
-    public class ColumnMapper
+    public partial class ColumnMapper
     {
         private readonly string siteUrl;
         private readonly ICredentials credentials;
@@ -84,12 +84,12 @@ namespace d
         }
 
         /// <summary>How a value of a managed metadata or lookup column was resolved.</summary>
-        public class FieldResolution
+        public partial class FieldResolution
         {
         }
 
         /// <summary>One value found for a lookup.</summary>
-        public class LookupEntry
+        public partial class LookupEntry
         {
         }
     }

@@ -46,7 +46,7 @@ namespace MetadataImport
     // ExportFileHandler (the export files of a working mode) is in Added/Other/SettingsTables.R3.cs.
 
     /// <summary>Writes the project's data of a working mode.</summary>
-    public class DataWriter
+    public partial class DataWriter
     {
         public DataWriter(string workingMode)
         {

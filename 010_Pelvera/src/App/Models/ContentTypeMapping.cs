@@ -100,7 +100,7 @@ internal System.Data.DataTable SchemaTable {
         }
     }
 /// <summary>
-/// Pattern used by the properties below. The getter returns the default, here AllItems, without
+/// Pattern used by the properties below. The getter returns the default, here UseDefault, without
 /// touching the row when __n454c6f140f66666ed64a6c90() returns false. Otherwise it returns the
 /// default when the cell is DBNull, and the stored value in any other case.
 /// </summary>
@@ -116,7 +116,7 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
             // before use, so afterwards it names the column touched last.
             QcuuO=Resources.Messages.czn();
             // The cell is compared with the DBNull singleton. A stored default is kept as DBNull,
-            // so this branch also covers a value that was explicitly set to AllItems.
+            // so this branch also covers a value that was explicitly set to UseDefault.
             if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO])) {
                 return Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault;
             }
@@ -130,8 +130,8 @@ public Pelvera.DocKIT.Controls.ContentTypeOptions ContentType {
         // is written. Every setter keeps this order.
         __n444fcef151d2d7ece3fc9587();
         QcuuO=Resources.Messages.czn();
-        // AllItems is stored as DBNull rather than as the enum value. Example: setting ContentType
-        // to AllItems leaves the cell DBNull, and the getter then returns AllItems. If the default
+        // UseDefault is stored as DBNull rather than as the enum value. Example: setting ContentType
+        // to UseDefault leaves the cell DBNull, and the getter then returns UseDefault. If the default
         // ever changes, the two getter returns and this comparison must change together. Otherwise
         // setting the old default stores DBNull and reads back as the new one.
         if (value==Pelvera.DocKIT.Controls.ContentTypeOptions.UseDefault) __nbfcebf0c7665626a77e0be88[QcuuO]=System.DBNull.Value;
@@ -168,7 +168,7 @@ public string ContentTypeName {
         }
     }
 /// <summary>
-/// Same pattern as ContentType, on its own column. AllItems is the default and is stored as DBNull.
+/// Same pattern as ContentType, on its own column. UseDefault is the default and is stored as DBNull.
 /// </summary>
 public Pelvera.DocKIT.Controls.ContentTypeOptions ParentContentType {
     get {
@@ -217,7 +217,7 @@ public string ParentContentTypeName {
         }
     }
 /// <summary>
-/// Default AllItems, stored as DBNull. SecondaryApprovalStatus follows the same rule on a separate
+/// Default None, stored as DBNull. SecondaryApprovalStatus follows the same rule on a separate
 /// column.
 /// </summary>
 public Pelvera.DocKIT.Controls.ContentApprovalStatusOptions ApprovalStatus {
@@ -388,7 +388,7 @@ public bool IsContentTypeHidden {
         }
     }
 /// <summary>
-/// Reads the column typed SystemDateUpdateOptions. DoNotUpdate is the default and is stored as
+/// Reads the column typed SystemDateUpdateOptions. None is the default and is stored as
 /// DBNull.
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions CreatedDateUpdate {
@@ -467,7 +467,7 @@ public bool IsCreatedDateLocked {
         }
     }
 /// <summary>
-/// Same default rule as CreatedDateUpdate: DoNotUpdate reads back when the cell is DBNull.
+/// Same default rule as CreatedDateUpdate: None reads back when the cell is DBNull.
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemDateUpdateOptions ModifiedDateUpdate {
     get {
@@ -740,7 +740,7 @@ public bool IsDocumentNumberLocked {
         }
     }
 /// <summary>
-/// From here on the update choices use SystemUserUpdateOptions. DoNotUpdate is the default and is
+/// From here on the update choices use SystemUserUpdateOptions. None is the default and is
 /// stored as DBNull.
 /// </summary>
 public Pelvera.DocKIT.Controls.SystemUserUpdateOptions RetentionUpdate {

@@ -237,7 +237,22 @@ Namespace Pelvera.Windows.Application.Data
         Public Sub Initialize(ByVal filePath As String, ByVal sheetName As String)
             Close()
             _document = SpreadsheetDocument.Open(filePath, False)
+            _filePath = filePath
+            _sheetName = sheetName
         End Sub
+
+        ' The workbook and sheet Initialize opened, which the one-row read below takes.
+        Private _filePath As String
+        Private _sheetName As String
+
+        ''' <summary>
+        ''' The column names and the one data row at the 1-based rowIndex of the sheet Initialize opened
+        ''' (the other version's preview reads, 010 App.Models and Export.Data ImportJob).
+        ''' </summary>
+        Public Function GetExtractedMetadataTable(ByVal rowIndex As Integer) As DataTable
+            Dim errorMessage As String = String.Empty
+            Return GetExtractedMetadataTable(_filePath, _sheetName, rowIndex, 1, errorMessage)
+        End Function
 
         Public Sub Close()
             If _document IsNot Nothing Then

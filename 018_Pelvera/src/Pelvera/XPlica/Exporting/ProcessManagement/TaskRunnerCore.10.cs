@@ -649,7 +649,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						this._itemIdTable.Add(spDocumentFile.ListItem.ID, destinationFile.ListItem.ID);
 					}
-					if (_taskSettings.SharePointContentOptions.WorkflowOption == SPContentOptions.WorkflowSettings.Migrate && _taskSettings.SharePointContentOptions.WorkflowType != WorkflowType.Preserve && spDocumentFile != null && destinationFile != null && spDocumentFile.ListItem != null && destinationFile.ListItem != null && this._workflowInstances != null && !this._workflowInstances.ContainsKey(destinationFile.ListItem) && spDocumentFile.ListItem.WorkflowAssociations.Count > 0)
+					if (_taskSettings.SharePointContentOptions.WorkflowOption == SPContentOptions.WorkflowSettings.Migrate && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.None && spDocumentFile != null && destinationFile != null && spDocumentFile.ListItem != null && destinationFile.ListItem != null && this._workflowInstances != null && !this._workflowInstances.ContainsKey(destinationFile.ListItem) && spDocumentFile.ListItem.WorkflowAssociations.Count > 0)
 					{
 						List<ISPAssociation> associations = new List<ISPAssociation>();
 						foreach (ISPAssociation association in spDocumentFile.ListItem.WorkflowAssociations)
@@ -659,7 +659,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 						_workflowInstances.Add(destinationFile.ListItem, associations);
 					}
-					if (_isSiteLevelMigration && _taskSettings.SharePointContentOptions.WorkflowOption == SPContentOptions.WorkflowSettings.Migrate && _taskSettings.SharePointContentOptions.WorkflowType != WorkflowType.Preserve && spDocumentFile != null && destinationFile != null && spDocumentFile.ParentList.ParentWeb.Version.VersionFamily == SPVersionFamily.SharePoint2013 && destinationFile.ParentList.ParentWeb.Version.VersionFamily == SPVersionFamily.SharePoint2013 && spDocumentFile.ListItem != null && destinationFile.ListItem != null && this._workflowInstances2013 != null && !this._workflowInstances2013.ContainsKey(destinationFile.ListItem))
+					if (_isSiteLevelMigration && _taskSettings.SharePointContentOptions.WorkflowOption == SPContentOptions.WorkflowSettings.Migrate && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.None && spDocumentFile != null && destinationFile != null && spDocumentFile.ParentList.ParentWeb.Version.VersionFamily == SPVersionFamily.SharePoint2013 && destinationFile.ParentList.ParentWeb.Version.VersionFamily == SPVersionFamily.SharePoint2013 && spDocumentFile.ListItem != null && destinationFile.ListItem != null && this._workflowInstances2013 != null && !this._workflowInstances2013.ContainsKey(destinationFile.ListItem))
 					{
 						List<string> workflowInstances = GetWorkflowInstances2013(spDocumentFile.ListItem);
 						if (workflowInstances.Count > 0)

@@ -391,7 +391,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // 7.0.0.4: Fixed workflows not migrated if a Sharepoint site has both 2010 and 2013 versions
                     if (_taskSettings.SharePointContentOptions.WorkflowOption ==
                             Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
-                        && _taskSettings.SharePointContentOptions.WorkflowType != XpUserMapping.Disable
+                        && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.None
                         && _workflowInstances != null && sourceListItem != null && destinationItem != null)
                     {
                         // Workflow instances are copied into a new list once per destination item,
@@ -417,7 +417,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     if (_isSiteLevelMigration
                         && _taskSettings.SharePointContentOptions.WorkflowOption ==
                             Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
-                        && _taskSettings.SharePointContentOptions.WorkflowType != XpUserMapping.Disable
+                        && _taskSettings.SharePointContentOptions.WorkflowType != SPContentOptions.WorkflowTypes.None
                         && _workflowInstances2013 != null && sourceListItem != null && destinationItem != null
                         && sourceListItem.GetList().GetStore().GetVersion().GetVersionFamily() == SPVersionFamily.SharePoint2013 &&
                         destinationItem.GetList().GetStore().GetVersion().GetVersionFamily() == SPVersionFamily.SharePoint2013

@@ -157,18 +157,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             if (_taskSettings.SharePointContentOptions.WorkflowOption == Exporting.Model.SPContentOptions.WorkflowSettings.Migrate
                                 && _taskSettings.SharePointContentOptions.WorkflowType != Exporting.Model.SPContentOptions.WorkflowTypes.None
                                 && _workflowInstances != null
-                                && !_workflowInstances.ContainsKey(destinationSPFolder.ParentPath)
-                                && sourceFolder.ParentPath.WorkflowInstances.Count > 0)
+                                && !_workflowInstances.ContainsKey(destinationSPFolder.ParentPath.AssociatedItem)
+                                && sourceFolder.ParentPath.AssociatedItem.WorkflowInstances.Count > 0)
                             {
                                 // The instances are copied into a new list so the map holds its
                                 // own collection, separate from the source folder's instance
                                 // collection.
                                 List<SPWorkflowInstanceManager> _instances = new List<SPWorkflowInstanceManager>();
-                                foreach (SPWorkflowInstanceManager instance in sourceFolder.ParentPath.WorkflowInstances)
+                                foreach (SPWorkflowInstanceManager instance in sourceFolder.ParentPath.AssociatedItem.WorkflowInstances)
                                 {
                                     _instances.Add(instance);
                                 }
-                                _workflowInstances.Add(destinationSPFolder.ParentPath, _instances);
+                                _workflowInstances.Add(destinationSPFolder.ParentPath.AssociatedItem, _instances);
                             }
 
                             // and, we need workflow instance and  workflow association table for 2013 to 2013 site level migration only
@@ -472,7 +472,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 _majorVersion = _contentApprovalStatus == XPlicaListManagement12.SPContentApprovalStatusType.Approved;
                             }
 
-                            _x64updater.CaptureDocumentSetVersion(destinationSPFolder.ListObject, destinationSPFolder.ListObject.ItemID, destinationSPFolder.RelativeUrl, _majorVersion, "", ref _captureLogDetailsUpdate);
+                            _x64updater.CaptureDocumentSetVersion(destinationSPFolder.ListObject, destinationSPFolder.ListObject.ID, destinationSPFolder.RelativeUrl, _majorVersion, "", ref _captureLogDetailsUpdate);
                             // Remembers the last document set captured, for code elsewhere in the
                             // class.
                             _lastCapturedFolder = destinationSPFolder.RelativeUrl;

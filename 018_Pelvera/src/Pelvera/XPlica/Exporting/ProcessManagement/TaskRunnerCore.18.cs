@@ -28,6 +28,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     using Web = Pelvera.SharePoint.Remoting.SPWeb;
     using List = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
     using ListItem = Pelvera.SharePoint.Remoting.SPListItem;
+    using WorkflowInstance = Pelvera.XPlica.Exporting.ProcessManagement.ItemWorkflow;
+    using Workflow = Pelvera.XPlica.Exporting.ProcessManagement.ItemWorkflow;
     using Field = Pelvera.SharePoint.Remoting.SPField;
 
     /// <summary>

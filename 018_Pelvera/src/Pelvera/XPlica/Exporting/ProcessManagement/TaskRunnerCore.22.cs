@@ -732,7 +732,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 FetchMetadata(_sourceList, sourceFolder.ListItemProperties, sourceFolder.SPVersionFamily, true);
             }
-            _metadataErrorDescription = AppendActionString(_metadataErrorDescription, SetColumnValues(targetFolder, ref _isMandatoryMetadataError));
+            _metadataErrorDescription = AppendActionString(_metadataErrorDescription, SetColumnValues(targetFolder.AssociatedItem, ref _isMandatoryMetadataError));
             _isMetadataError |= _metadataErrorDescription != string.Empty;
             if (_listCache.SpecifcValueFields.Count > 0)
             {

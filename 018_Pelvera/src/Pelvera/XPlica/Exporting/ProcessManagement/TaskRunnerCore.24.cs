@@ -264,7 +264,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // libraries always take a major version.
                                     if (targetFolder.ParentList.DoesContainDocumentSetItems)
                                     {
-                                        if (this._contentApprovalStatus == ModerationStatusType.Approved)
+                                        if (this._contentApprovalStatus == XPlicaListManagement12.SPContentApprovalStatusType.Approved)
                                         {
                                             isMajorVersion = true;
                                         }
@@ -338,7 +338,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     }
                                     this._entryFolderCompleted++;
                                 }
-                                this.UpdateNavigationLink(this._sourceList.ListId, this._destinationList.ListId, sourceFolder.Name, targetFolder.Name);
+                                this.UpdateNavigationLink(this._sourceList.ParentWeb, this._destinationList.ParentWeb, sourceFolder.Name, targetFolder.Name);
 
                                 // Statistics are loaded, incremented and saved once for every
                                 // successful folder.

@@ -498,7 +498,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 {
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourceHelper.viewMigration_UpdateListViewsImportCatch, ResourceHelper.viewMigration_UpdateListViewsImportCatchWrite, ex.Message);
                                 }
-                                UpdateNavigationLink(_sourceList.GetRequestManager(), _destinationList.GetRequestManager(), _actionSource, _actionDestination);
+                                UpdateNavigationLink(_sourceList.ParentWeb, _destinationList.ParentWeb, _actionSource, _actionDestination);
                                 this._actionDestinationItemName = filePathInformation.GetItemName();
                                 // Result 3 marks a view listed for overwrite. Result 1 marks a
                                 // newly created view, set only when item migration may proceed.
@@ -718,7 +718,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 {
                                     this._actionDestination = this._destinationList.GetRequestManager().GetBaseURL() + ResourceHelper.PathForwardSlash + destinationTrimmedPath;
                                 }
-                                UpdateNavigationLink(_sourceList.GetRequestManager(), _destinationList.GetRequestManager(), _actionSource, _actionDestination);
+                                UpdateNavigationLink(_sourceList.ParentWeb, _destinationList.ParentWeb, _actionSource, _actionDestination);
                                 this._actionDestinationItemName = sourceItem.GetItemName();
                                 this._actionResult = 3;
                                 this._actionStatus = ResourceHelper.ErrorMetadataMigrationSuccessMessage;

@@ -670,7 +670,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // Only on servers up to SharePoint 2010 is the raw value run
                                     // through FormatCalculatedValue. Newer servers return it
                                     // already formatted.
-                                    if (this._sourceList.ParentWeb.Context.ServerVersion <= SharePointVersion.SharePoint2010)
+                                    if (this._sourceList.ParentWeb.Context.ServerVersion.Family <= SPVersionFamily.SharePoint2010)
                                     {
                                         metadataValue = field.FormatCalculatedValue(colum.ColumnValue.ToString());
                                     }

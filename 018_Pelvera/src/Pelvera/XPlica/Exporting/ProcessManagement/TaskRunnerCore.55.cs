@@ -49,7 +49,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             _eventSource.OnTaskRunnerMarquee(false);
 
             // Dictionary instance to hold associated workflow identifier at site collection level.
-            _workflowInstances = new Dictionary<Guid, List<AssociationRuleItem>>();
+            _workflowInstances = new Dictionary<SPListItem, List<AssociationRuleItem>>();
 
             // Dictionary instance to hold associated workflow identifier at site collection level meant for SP 2013.
             _workflowInstances2013 = new Dictionary<SPListItem, List<string>>();

@@ -63,7 +63,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         // records it through TrackImportProcess. A success never calls
                         // TrackImportProcess from here.
                         isItemAdded = false;
-                        _runnerCore._actionResult = ActionResult.ListCreationFailed;
+                        _runnerCore._actionResult = ActionResults.ListCreationFailed;
                         _runnerCore._actionStatus = br.lm();
                         _runnerCore._actionRemarks = ex.Message;
                         _runnerCore._actionStatusIndex = ActionStatusIndex.Error;
@@ -314,7 +314,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                             string collabPath = string.Empty;
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(br.ks(), br.la(), br.ld());
 
-                                            collabPath = dataItem.Folder.RelativeUrl.Replace(_runnerCore._sourceList.RootFolderUrl, _runnerCore._destinationList.RootFolderUrl);
+                                            collabPath = dataItem.Folder.RelativeUrl.Replace(_runnerCore._sourceList.RootFolderUrl(), _runnerCore._destinationList.RootFolderUrl());
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(br.ks(), br.la(), br.le());
 
                                             // For example, with source root /Lists/A and
@@ -355,7 +355,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                                 // and may run again in the outer finally below,
                                                 // since isItemAdded stays false.
                                                 isItemAdded = false;
-                                                _runnerCore._actionResult = ActionResult.ListCreationFailed;
+                                                _runnerCore._actionResult = ActionResults.ListCreationFailed;
                                                 _runnerCore._actionStatus = br.lm();
                                                 _runnerCore._actionRemarks = ex.Message;
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(br.ln(), br.lo(), ex.Message);
@@ -392,7 +392,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
 
                     } catch (Exception ex) {
                         isItemAdded = false;
-                        _runnerCore._actionResult = ActionResult.ListItemCreationFailed;
+                        _runnerCore._actionResult = ActionResults.ListItemCreationFailed;
                         _runnerCore._actionStatus = br.lt();
                         _runnerCore._actionRemarks = ex.Message;
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(br.ks(), br.lu(), ex.Message);

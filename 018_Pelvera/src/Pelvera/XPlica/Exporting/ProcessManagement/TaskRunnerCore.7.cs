@@ -303,7 +303,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     string masterurl = null;
                                     string customMastersurl = null;
                                     string sampleUrl = "";
-                                    if (_taskSettings.WebPageOption.MasterPageOption == MasterPageOption.UpdateWithSite)
+                                    if (_taskSettings.WebPageOption.MasterPageOption == WebPageOptions.MasterPageOptions.Migrate)
                                     {
 
 
@@ -320,7 +320,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         masterurl = sourceSubWeb.MasterUrl.Replace(sa, da);
 
                                     }
-                                    if (_taskSettings.WebPageOption.ThemeOption == ThemeOption.UpdateWithSite)
+                                    if (_taskSettings.WebPageOption.ThemeOption == WebPageOptions.ThemeOptions.Migrate)
                                     {
 
                                        

@@ -34,7 +34,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             get { return _url; }
             set { _url = value; }
         }
-        public XL15.WebParts WebPart
+        public SPWebPart WebPart
         {
             get { return _webPart; }
             set { _webPart = value; }

@@ -1,0 +1,109 @@
+// Names the main version's TaskRunnerCore partials read and no file of the first commit holds (missing from the first
+// commit): SPServerVersion with SPVersion.GetServerVersion() (.21 compares the destination server with SharePoint 2010 and
+// 2013 before it updates system metadata), the workflow definition scopes .49 sets (WorkflowRestrictScopes, beside
+// WorkflowRestrictTypes in TaskRunnerCore.Steps.cs) and .57's reference-column suffix (StringExtension). The string
+// members are placeholders holding their own names (BUILD.md: hidden strings and missing resources). CanAllowToImport
+// is the main version's form of the copy's (Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.cs); GetApprovalText
+// is SetContentApprovalStatus' (_CoUpU) inverse. ActionResult is the
+// runner's result property WebDetailsCache sets (.61's result constants are TaskRunnerCore.ActionResults, Names.cs).
+using System.Collections.Generic;
+using Pelvera.DMS;
+using Pelvera.SharePoint.Remoting;
+
+namespace Pelvera.XPlica.Exporting.ProcessManagement
+{
+    /// <summary>A SharePoint server's release, numbered as 032's SPVersionFamily (so later releases and Online compare above
+    /// SPServer2013).</summary>
+    public enum SPServerVersion
+    {
+        SPServer2007 = SPVersionFamily.SharePoint2007,
+        SPServer2010 = SPVersionFamily.SharePoint2010,
+        SPServer2013 = SPVersionFamily.SharePoint2013
+    }
+
+    internal static class SPServerVersionMembers
+    {
+        /// <summary>The server release of a site's version (its family).</summary>
+        public static SPServerVersion GetServerVersion(this SPVersion version) => (SPServerVersion)(int)version.Family;
+    }
+
+    /// <summary>The suffix .57 gives a reference column's display name in a migration rule row.</summary>
+    internal static partial class StringExtension
+    {
+        public const string REFERENCE_IDENTIFIER = nameof(REFERENCE_IDENTIFIER);
+    }
+
+    public partial class TaskRunnerCore
+    {
+        /// <summary>The result of the current action (below 0 an error), as WebDetailsCache sets it before TrackImportProcess.</summary>
+        internal int ActionResult
+        {
+            get { return _actionResult; }
+            set { _actionResult = value; }
+        }
+
+        /// <summary>
+        /// The text of a content approval status that replaces the status smart tag of the approval comment (.22, .31): the
+        /// name the list's status table gives it (SPList.History(): name to DMSApprovalStatus, as SetContentApprovalStatus
+        /// reads it), else the status's own name.
+        /// </summary>
+        private string GetApprovalText(XPlicaListManagement12.SPContentApprovalStatusType status, Dictionary<string, int> statusTable)
+        {
+            if (statusTable != null)
+            {
+                foreach (KeyValuePair<string, int> entry in statusTable)
+                {
+                    if (ApprovalStatusOf((DMSApprovalStatus)entry.Value) == status)
+                    {
+                        return entry.Key;
+                    }
+                }
+            }
+            return status.ToString();
+        }
+
+        private static XPlicaListManagement12.SPContentApprovalStatusType? ApprovalStatusOf(DMSApprovalStatus status)
+        {
+            switch (status)
+            {
+                case DMSApprovalStatus.ApprovalStatusApproved: return XPlicaListManagement12.SPContentApprovalStatusType.Approved;
+                case DMSApprovalStatus.ApprovalStatusRejected: return XPlicaListManagement12.SPContentApprovalStatusType.Denied;
+                case DMSApprovalStatus.ApprovalStatusPending: return XPlicaListManagement12.SPContentApprovalStatusType.Pending;
+                case DMSApprovalStatus.ApprovalStatusDraft: return XPlicaListManagement12.SPContentApprovalStatusType.Draft;
+                case DMSApprovalStatus.ApprovalStatusScheduled: return XPlicaListManagement12.SPContentApprovalStatusType.Scheduled;
+                default: return null;
+            }
+        }
+
+#if MAIN_TASKRUNNERCORE
+        /// <summary>
+        /// True when the current item must not be imported (.21, .22, .25, .31 then mark it cancelled with -10): its metadata
+        /// could not be taken over (extraction, author/editor, dates or content type failed) and the task does not continue
+        /// with metadata warnings. A system-user or mandatory-field error is reported apart (.25).
+        /// </summary>
+        private bool CanAllowToImport
+        {
+            get
+            {
+                bool hasWarnings = _isMetadataError || _isCreatedByError || _isModifiedByError || _isCreatedDateError
+                    || _isModifiedDateError || _isContentTypeError;
+                return _taskSettings.Metadata.DoesContinueWithWarnings == false && hasWarnings;
+            }
+        }
+#endif
+
+        /// <summary>The scopes .49 restricts a 2013 workflow definition to (its RestrictToScope property).</summary>
+        internal static class WorkflowRestrictScopes
+        {
+            public static string SharedScope()
+            {
+                return nameof(SharedScope);
+            }
+
+            public static string ListScope()
+            {
+                return nameof(ListScope);
+            }
+        }
+    }
+}
