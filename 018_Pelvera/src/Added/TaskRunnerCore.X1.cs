@@ -1,12 +1,19 @@
-// Names the main version's TaskRunnerCore partials read and no file of the first commit holds (missing from the first
-// commit): SPServerVersion with SPVersion.GetServerVersion() (.21 compares the destination server with SharePoint 2010 and
-// 2013 before it updates system metadata), the workflow definition scopes .49 sets (WorkflowRestrictScopes, beside
-// WorkflowRestrictTypes in TaskRunnerCore.Steps.cs) and .57's reference-column suffix (StringExtension). The string
-// members are placeholders holding their own names (BUILD.md: hidden strings and missing resources). CanAllowToImport
-// is the main version's form of the copy's (Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.cs); GetApprovalText
-// is SetContentApprovalStatus' (_CoUpU) inverse. ActionResult is the
-// runner's result property WebDetailsCache sets (.61's result constants are TaskRunnerCore.ActionResults, Names.cs).
+// Members the main version's TaskRunnerCore partials read and no file of the first commit holds (missing from the first
+// commit): SPServerVersion with SPVersion.GetServerVersion() (.21 compares the destination server with SharePoint 2010
+// and 2013 before it updates system metadata); the runner's ActionResult property, which WebDetailsCache sets (.61's
+// result constants are TaskRunnerCore.ActionResults, Names.cs); GetApprovalText (.22, .31: the inverse of _CoUpU's
+// SetContentApprovalStatus); the main version's CanAllowToImport (.21, .22, .25, .31; the non-partial copy
+// Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.cs holds another version's); GetMetadataRowForFile (.23,
+// .31: the file form of .22's GetMetadataRowForFolder); BeginDocumentVersioning (.21, .22: the check-out that
+// EndDocumentVersioning's check-in closes); the author field's internal name .44 writes back (ItemField);
+// and the placeholders, holding their own names (BUILD.md: hidden strings), for the workflow definition scopes .49 sets
+// (WorkflowRestrictScopes, beside WorkflowRestrictTypes in TaskRunnerCore.Steps.cs) and .57's reference-column suffix
+// (StringExtension).
+using System;
 using System.Collections.Generic;
+using System.Data;
+using Pelvera.Windows.Application.Logging;
+using Pelvera.Windows.Application.Text;
 using Pelvera.DMS;
 using Pelvera.SharePoint.Remoting;
 
@@ -90,7 +97,62 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 return _taskSettings.Metadata.DoesContinueWithWarnings == false && hasWarnings;
             }
         }
+
+        /// <summary>
+        /// Begins a new version of an existing destination file before its content is written (.21, .22): checks it out, so
+        /// that EndDocumentVersioning's check-in (.22) ends the version. A failed check-out leaves its text in
+        /// _actionRemarks (CheckOut, .24); exceptions are logged and return false.
+        /// </summary>
+        private bool BeginDocumentVersioning(SPFile file)
+        {
+            bool functionReturnValue = false;
+            try
+            {
+                functionReturnValue = CheckOut(file);
+            }
+            catch (Exception exc)
+            {
+                functionReturnValue = false;
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.ARS_INITIALIZE_ASYNC_IMPORT, nameof(BeginDocumentVersioning), exc.Message);
+            }
+            return functionReturnValue;
+        }
+
+        /// <summary>
+        /// The metadata lookup rows of a file (.23, .31), as GetMetadataRowForFolder (.22) finds a folder's: with a batch file
+        /// as the lookup its first row always applies, else the rows whose file path is the file's. Null when there is no
+        /// table or on error.
+        /// </summary>
+        private DataRow[] GetMetadataRowForFile(string absoluteSourceFilePath)
+        {
+            DataRow[] rows = null;
+            try
+            {
+                if (_metadataTable != null)
+                {
+                    if (_taskSettings.IsBatchFileUsedAsLookupFile == true)
+                    {
+                        rows = new DataRow[] { _metadataTable.Rows[0] };
+                    }
+                    else
+                    {
+                        rows = _metadataTable.Select(string.Format("mlc.FilePath = {0}", StringFormat.Quotes(absoluteSourceFilePath)));
+                    }
+                }
+            }
+            catch (Exception exc)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.ARS_ERROR, Resources.ARS_EXECUTE_JOB, new object[] { exc.Message, absoluteSourceFilePath });
+            }
+            return rows;
+        }
 #endif
+
+        /// <summary>The internal names of the item fields .44 writes back on an item (MapItemField): its author.</summary>
+        internal static class ItemField
+        {
+            public const string CreatedBy = "Author";
+        }
 
         /// <summary>The scopes .49 restricts a 2013 workflow definition to (its RestrictToScope property).</summary>
         internal static class WorkflowRestrictScopes
