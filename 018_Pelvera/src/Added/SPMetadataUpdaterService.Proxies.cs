@@ -174,6 +174,17 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
             return (RoleAssignment[])r[0];
         }
 
+        // The list's role assignments in portions of 100 (036's GetAssociatedPermissionForList; the list by its URL).
+        [SoapHeader("SPMetadataFetcherHeaderValue")]
+        [SoapDocumentMethod(Ns + "GetAssociatedPermissionForList", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public RoleAssignment[] GetAssociatedPermissionForList(string listUrl, ref int index, ref bool hasCompleted)
+        {
+            object[] r = Invoke("GetAssociatedPermissionForList", new object[] { listUrl, index, hasCompleted });
+            index = (int)r[1];
+            hasCompleted = (bool)r[2];
+            return (RoleAssignment[])r[0];
+        }
+
         [SoapHeader("SPMetadataFetcherHeaderValue")]
         [SoapDocumentMethod(Ns + "BreakRoleInheritanceOfListItem", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public void BreakRoleInheritanceOfListItem(string itemUrl, int memberId, string userGroupExistance, string[] roles) { Invoke("BreakRoleInheritanceOfListItem", new object[] { itemUrl, memberId, userGroupExistance, roles }); }

@@ -46,7 +46,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private ulong _overallItemsToProcess;
         private ulong _overallSize;
         private DataRow _metadataRuleRow;
-        private int _index;
+        // internal: WebDetailsCache passes the runner's current index on to UpdateRunnerUI.
+        internal int _index;
         private ExportResult _exportResult = ExportResult.TaskNotStarted;
         // Keyed by the destination item the 2013 workflow instances are started on (.10, .13, .14 add, .18 creates and starts them).
         private Dictionary<SPListItem, List<string>> _workflowInstances2013;

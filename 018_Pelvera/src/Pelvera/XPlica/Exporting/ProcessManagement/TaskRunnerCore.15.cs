@@ -207,7 +207,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 && _sourceList.ParentWeb.WebApplication.VersionFamily > SPVersionFamily.SharePoint2010)
                             {
                                 BreakRoleInheritance(sourceFolder, false, destinationSPFolder.RelativeUrl, destinationSPFolder.Url, sourceFolder.Url,
-                                    sourceFolder.ContentTypes);
+                                    sourceFolder.HasUniqueRoleAssignments);
                             }
                         }
                     }
@@ -305,7 +305,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         // catch below only logs that error.
                                         string url = sourceFolder.Url.Substring(_sourceWeb.Url.Length).TrimStart('/');
 
-                                        var _pageHtml = _sourceWeb.GetList(url);
+                                        var _pageHtml = _sourceWeb.GetList(url).GetPageHtml();
 
 
                                         ParseHTML _obj = new ParseHTML();

@@ -455,7 +455,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             if (((taskType.Contains(LocalizedResources.TaskRunner_Core_FileType()) || taskType.Contains(LocalizedResources.TaskRunner_Core_DataExcelType()))))
             {
                 // Both evaluation branches currently assign the same value.
-                if (Usage.Product.EvalType == Usage.EvalTypeEnum.BetaEval)
+                if (Usage.Product.EvalType == Usage.EvalTypeEnum.Eval)
                 {
                     objectType = LocalizedResources.TaskRunner_Core_FileType();
                 }

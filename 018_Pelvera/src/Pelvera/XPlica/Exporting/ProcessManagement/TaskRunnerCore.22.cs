@@ -454,8 +454,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     SPListCore core2 = _destinationList.DestinationSiteSPVFc.GetSPList(finalDestinationFolder);
                     core = core2.GetFolder(finalDestinationFolder);
-                    core2.DateFormat(_taskSettings.Lookup.DateFormat);
-                    core2.TimeFormat(_taskSettings.Lookup.TimeFormat);
+                    core2.DateFormat = _taskSettings.Lookup.DateFormat;
+                    core2.TimeFormat = _taskSettings.Lookup.TimeFormat;
                     core2.UserOption(UserIDQueryType.ById);
                     // This assumes finalDestinationFolder starts with the site URL followed by a
                     // separator. A shorter folder URL would make Substring throw, and the outer
@@ -768,14 +768,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // With the Source option, approval is copied from the source folder's
                             // status and version label, and the comment macro is then replaced
                             // with that text.
-                            _contentApprovalStatusErrorDescription = SetContentApprovalStatus(sourceFolder.ListItemProperties[Resources.ARS_APPROVALSTATUS].ToString(), true, ((SPListItemVersioningCore)(sourceFolder).VersionInformation).VersionLabel);
-                            approvalText = GetApprovalText(_contentApprovalStatus, ((SPListItemVersioningCore)(sourceFolder).VersionInformation).VersionLabel);
+                            _contentApprovalStatusErrorDescription = SetContentApprovalStatus(sourceFolder.ListItemProperties[Resources.ARS_APPROVALSTATUS].ToString(), true, sourceFolder.ContainingList.History());
+                            approvalText = GetApprovalText(_contentApprovalStatus, sourceFolder.ContainingList.History());
                             ReplaceContentApprovalCommentMacro(approvalText);
                             break;
                         default:
                             _contentApprovalStatusErrorDescription = "";
-                            _contentApprovalStatus = _columnMappingSettings.MetadataSettings.FolderContentApprovalStatus;
-                            approvalText = GetApprovalText(_contentApprovalStatus, ((SPListItemVersioningCore)(sourceFolder).VersionInformation).VersionLabel);
+                            _contentApprovalStatus = _columnMappingSettings.MetadataSettings.FolderContentApprovalStatus.ToApprovalStatus();
+                            approvalText = GetApprovalText(_contentApprovalStatus, sourceFolder.ContainingList.History());
                             ReplaceContentApprovalCommentMacro(approvalText);
                             break;
                     }

@@ -816,7 +816,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     default:
                         {
                             _contentApprovalStatusErrorDescription = "";
-                            _contentApprovalStatus = _columnMappingSettings.MetadataSettings.FileContentApprovalStatus;
+                            _contentApprovalStatus = _columnMappingSettings.MetadataSettings.FileContentApprovalStatus.ToApprovalStatus();
                             comment = GetApprovalText(_contentApprovalStatus, item.ParentList.History());
                             ReplaceContentApprovalCommentMacro(comment);
 

@@ -77,9 +77,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(CommonConstants.MethodUpdateMetadataValue, ConstantsApp.CnstLogCategoryFunctionMessage, new object[] { AppConstants.FILECHECKOUTFAILED, ex.Message });
                 }
 
-                // Only the result of Update decides success. Version and size are read after it,
-                // so they reflect the state the server returns once the update is applied.
-                isUpdationSuccess = file.Update();
+                // Update reports a failure by throwing (caught below, which returns false). Version and
+                // size are read after it, so they reflect the state the server returns once the update is applied.
+                file.Update();
 
                 fileVersion = file.Version.ToString();
                 fileSize = file.Size.ToString();

@@ -144,7 +144,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         {
                                             try
                                             {
-                                                LibraryMetadataColumn sourceColumn = null;
+                                                LibraryMetadataColumn sourceColumn = default(LibraryMetadataColumn);
                                                 // The indexer throws if the companion column is
                                                 // absent. The enclosing try catches that and logs
                                                 // it, so the loop carries on.

@@ -538,7 +538,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 if (_taskSettings.Lookup.ColumnMappingTemplate != string.Empty)
                                 {
-                                    if (_columnMappingSettings.MetadataSettings.AlternateFileCreatedByType == AlternatevlaueType.User)
+                                    if (_columnMappingSettings.MetadataSettings.AlternateFileCreatedByType == AlternatevlaueType.FileCreatedBy)
                                     {
                                         string error = string.Empty;
                                         // The alternate user is looked up by account id on the
@@ -684,7 +684,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 if (_taskSettings.Lookup.ColumnMappingTemplate != string.Empty)
                                 {
-                                    if (_columnMappingSettings.MetadataSettings.AlternateFileModifiedByType == AlternatevlaueType.User)
+                                    if (_columnMappingSettings.MetadataSettings.AlternateFileModifiedByType == AlternatevlaueType.FileModifiedBy)
                                     {
                                         string error2 = string.Empty;
                                         _fileModifiedById = _destinationList.GetUserId(_columnMappingSettings.MetadataSettings.AlternateFileModifiedBy, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.AccountID, ref error2);

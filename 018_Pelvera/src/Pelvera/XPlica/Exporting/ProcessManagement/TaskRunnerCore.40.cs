@@ -495,7 +495,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 bool latestVersionSuppressUpdate = true;
                                 bool checkoutUpdateNeeded = false;
                                 bool isUpdateEnablebled = true;
-                                ContentApprovalStatusOptions columnMappingApprovalStatus = _columnMappingSettings.MetadataSettings.FileContentApprovalStatus;
+                                ContentApprovalStatusOptions columnMappingApprovalStatus = _columnMappingSettings.MetadataSettings.FileContentApprovalStatus.ToStatusOption();
 
                                 // Suppressing the version means turning versioning off around the
                                 // write, so the metadata change does not add a version. This is

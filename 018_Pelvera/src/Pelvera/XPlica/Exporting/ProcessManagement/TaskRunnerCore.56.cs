@@ -297,7 +297,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             _x64updaterSource = null;
                         }
                         _x64updaterSource = new SPMetadataRemoteUpdater(_web.GetUrl(), _web.GetUserName(), requestManager, _web.GetWebMode());
-                        _list.RequestManager.SetConnectionType(ConnectionType.ObjectModel);
+                        _list.RequestManager.SetConnectionType(Pelvera.SharePoint.Remoting.ConnectionType.ConectedThroughProduct);
                     }
 
                     _list.SetDateFormat(_taskSettings.Lookup.DateFormat);
@@ -315,7 +315,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         _x64updater = null;
                     }
                     _x64updater = new SPMetadataRemoteUpdater(_web.GetUrl(), _web.GetUserName(), requestManager, _web.GetWebMode());
-                    _web.RequestManager.SetConnectionType(ConnectionType.ObjectModel);
+                    _web.RequestManager.SetConnectionType(Pelvera.SharePoint.Remoting.ConnectionType.ConectedThroughProduct);
                     _list = null;
                 }
                 return _list;

@@ -315,7 +315,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // and the destination then takes the source's RequireModeration value.
                     if (destinationList != null && sourceList.BaseTemplate == 108 && sourceList.EnableModeration)
                     {
-                        destinationList.EnableModeration = sourceList.RequireModeration;
+                        destinationList.SetEnableModeration(sourceList.RequireModeration);
                     }
 
                     // This records a successful creation for TrackImportProcess. Status index 2

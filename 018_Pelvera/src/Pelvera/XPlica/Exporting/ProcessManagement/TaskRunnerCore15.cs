@@ -646,7 +646,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     // Once false, the flag stays false for the remaining rules, because of the &&
                     // with its own previous value.
-                    _applyMigrationConditionForFolders = _applyMigrationConditionForFolders && _columnMappingSettings.MetadataSettings.FolderContentTypeOption != FolderContentType.SourceFolderStructure;
+                    _applyMigrationConditionForFolders = _applyMigrationConditionForFolders && _columnMappingSettings.MetadataSettings.FolderContentTypeOption != Pelvera.XPlica.ContentTypeOptions.FromSource;
 
                     // This is reassigned on every pass, so after the loop it holds all rules
                     // joined and trimmed of the trailing separator.
@@ -692,7 +692,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                     }
 
-                    _applyMigrationConditionForFolders = _applyMigrationConditionForFolders && _columnMappingSettings.MetadataSettings.FolderContentTypeOption != FolderContentType.SourceFolderStructure;
+                    _applyMigrationConditionForFolders = _applyMigrationConditionForFolders && _columnMappingSettings.MetadataSettings.FolderContentTypeOption != Pelvera.XPlica.ContentTypeOptions.FromSource;
 
                     _migrationConditionQuery = migrationQueryBuilder.ToString().Trim();
                 }
