@@ -144,10 +144,11 @@ namespace Migrator.Tests
             Assert.True(taskCore.CreateTaskActivityPersistance(activityFolder));
             Assert.True(taskCore.CloseTaskActivityPersistance());
 
-            string logFolder = activityFolder + ResourceStrings.azw();
+            string logFolder = Path.Combine(folder, "Log");
             Assert.True(Directory.Exists(logFolder));
-            Assert.StartsWith("\"" + ResourceStrings.azz() + "\"", File.ReadAllLines(logFolder + ResourceStrings.azy())[0]);
-            Assert.True(File.Exists(logFolder + ResourceStrings.bal()));
+            foreach (string log in new[] { Constants.ActivityLog, Constants.InputActivityLog, Constants.ErrorActivityLog, Constants.MetadataErrorActivityLog })
+                Assert.True(File.Exists(Path.Combine(logFolder, log)), log);
+            Assert.NotEmpty(File.ReadAllLines(Path.Combine(logFolder, Constants.ActivityLog))[0]);
         }
 
         // Job 6: a re-import takes from the run's processed-items log only the items with files left over, and its

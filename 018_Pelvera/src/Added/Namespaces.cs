@@ -349,3 +349,10 @@ namespace Pelvera.DMS.Contracts { }
 namespace Pelvera.Utils { }
 namespace Pelvera.SharePoint.Remoting.Logging { }
 namespace Pelvera.Windows.UI { }
+// WorkSpaceDetails.cs (a plain data holder) imports another edition's viewer and analysis namespaces; it uses no type
+// from them. (Its imports of that edition's CSOM wrapper point at the client library, its Field/List/View/Version
+// aliases at 032's model: a Pelvera.CSOM namespace would hide .28's CSOM alias.)
+namespace Pelvera.Office.DocumentViewer.FolderExplorer { }
+namespace Pelvera.XPlica.Exporting.Analysis { }
+namespace XPlicaListManagement15 { }
+namespace Pelvera.Windows.Common { }

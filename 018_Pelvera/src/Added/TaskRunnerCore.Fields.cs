@@ -304,9 +304,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private DataTable _tableImportedItems;
         private List<ListTemplate> _targetListTemplates;
         private string _taskHistoryPath;
-        private string _taskName;
+        private string _taskName = string.Empty;
         private string _taskRunUpdationPath;
-        private string _taskType;
+        private string _taskType = string.Empty;
         private TextReader _textReader;
         private int _totalErrors;
         private int _totalFiles;

@@ -36,6 +36,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private IList _targetWebTemplates;
         // Web parts to set up again once the whole web is migrated (.17, .44), and the list-level web part pages (.10, .18).
         private List<WebpartInfo> _webPartsToRetry;
+        /// <summary>The workspaces of the site (.44 makes the list; WorkSpaceDetails holds one).</summary>
+        private List<WorkSpaceDetails> _workSpaceDetails;
         private IList _webPartsForListLevel;
         // The source navigation of each destination web, by its URL, applied at the end of the run (.2, .44, .52).
         private IDictionary _topLinkNodes;

@@ -56,6 +56,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
+        /// Changes the web's template (.44, when the destination web's template differs from the source's): true when it
+        /// was changed. SharePoint applies a template only to a web being created, and neither 032's web nor its services
+        /// offer a change in place, so the template stands as it is (false: .44 then records no change).
+        /// </summary>
+        public static bool UpdateTemplate(this SPWeb web, string templateName, string title) => false;
+
+        /// <summary>
         /// The header a metadata source names the column by (.23: a required column with none, and no value from the
         /// list cache, gets its default). The one model reads columns from SharePoint only; no source header stands
         /// behind them, so it is empty.

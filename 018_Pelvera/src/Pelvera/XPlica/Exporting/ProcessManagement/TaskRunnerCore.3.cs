@@ -127,9 +127,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                                                 string rootListFolderName = string.Empty;
                                                 // The root folder lookup only happens when the web
-                                                // part action option is Yes. Otherwise actionRemarks
+                                                // part action option is Replace. Otherwise actionRemarks
                                                 // stays empty.
-                                                if (_taskSettings.Webparts.webPartAction == RequestOption.Yes)
+                                                if (_taskSettings.Webparts.webPartAction == ExistingWebpartSettings.Replace)
                                                 {
                                                     // The leading slash is trimmed before the folder
                                                     // lookup. In the example above the lookup gets

@@ -1269,7 +1269,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 							{
 								RemoteObjectType relativeTargetObjectType = RemoteObjectType.Web; //Use temp object only
 								object _sourceObject = _sourceList.Web.GetFolderByRelativeURL(_sourcePath, ref relativeTargetObjectType);
-								DataRow _row1 = PrepareExport(false, _destinationList.Web, true);
+								PrepareExport(false, _destinationList.Web, true);
 								Export(_sourceObject, relativeTargetObjectType, false);
 							}
 							else

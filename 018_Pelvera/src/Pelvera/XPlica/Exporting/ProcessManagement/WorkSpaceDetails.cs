@@ -2,17 +2,17 @@ using System;
 using System.Security;
 using System.Collections.Generic;
 using Pelvera.Office.DocumentViewer.FolderExplorer;
-using Pelvera.CSOM.Lists;
-using Pelvera.CSOM.Taxonomy;
-using Pelvera.CSOM.Utilities;
+using Microsoft.SharePoint.Client;
+using Microsoft.SharePoint.Client.Taxonomy;
+using Microsoft.SharePoint.Client.Utilities;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.XPlica.Exporting.Analysis;
 using XPlicaListManagement15;
-using Field = Pelvera.CSOM.Lists.Field;
-using List = Pelvera.CSOM.Lists.List;
-using Version = Pelvera.SharePoint.Remoting.Version;
-using View = Pelvera.CSOM.Lists.View;
+using Field = Pelvera.SharePoint.Remoting.SPField;
+using List = Pelvera.SharePoint.Remoting.SPList;
+using Version = Pelvera.SharePoint.Remoting.SPVersion;
+using View = Pelvera.SharePoint.Remoting.SPView;
 using Pelvera.Windows.Common;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
