@@ -2,3 +2,4 @@
 using System.Runtime.CompilerServices;
 
 [assembly: InternalsVisibleTo("Migrator.Tests")]
+[assembly: InternalsVisibleTo("Programs.Tests")]

@@ -68,7 +68,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private Dictionary<string, string> _defaultMetadataCollection;
         private DefaultReferenceMapping _defaultReferenceMappings;
         private List<string> _dependentLookUpHiddenLists;
-        private ICredentials _destinationCredentials;
+        private ICredentials _destinationCredentials { get { return destinationCredentials; } set { destinationCredentials = value; } }
         private string _destinationDomainUserName;
         private string _destinationPath;
         private DateTime _discussionLastUpdatedTime;
@@ -291,7 +291,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private List<string> _sitesCreatedByXPlica;
         private string _siteTemplateName;
         private List<string> _skipCustomListWorkflows;
-        private ICredentials _sourceCredentials;
+        // The credentials and sign-in modes the constructors hand the base (TaskRunnerBase), read here under the runner's names.
+        private ICredentials _sourceCredentials { get { return sourceCredentials; } set { sourceCredentials = value; } }
         private string _sourceFileCreatedById;
         private string _SourceFileModifiedById;
         private string _sourceFolderCreatedByID;
@@ -304,9 +305,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private DataTable _tableImportedItems;
         private List<ListTemplate> _targetListTemplates;
         private string _taskHistoryPath;
-        private string _taskName = string.Empty;
+        internal string _taskName = string.Empty;
         private string _taskRunUpdationPath;
-        private string _taskType = string.Empty;
+        internal string _taskType = string.Empty;
         private TextReader _textReader;
         private int _totalErrors;
         private int _totalFiles;

@@ -25,10 +25,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private List<string> _processedWorkflowHistorylistCollection = new List<string>();
         // Groups this run created on the destination: group id to group name.
         private Dictionary<string, string> _xplicaCreatedGroupCollection = new Dictionary<string, string>();
-        // The window the request managers show their sign-in prompts over, and the sign-in modes of both sites (032).
+        // The window the request managers show their sign-in prompts over, and the sign-in modes of both sites (032),
+        // those the constructors hand the base (TaskRunnerBase).
         private System.Windows.Forms.Form _parentWindow;
-        private Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode _sourceAuthenticationMode;
-        private Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode _destinationAuthenticationMode;
+        private Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode _sourceAuthenticationMode { get { return sourceAuthenticationMode; } }
+        private Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode _destinationAuthenticationMode { get { return destinationAuthenticationMode; } }
         // The client of the program's server service on the destination web (TaskRunnerCore.26 holds the source web's).
         private SOM.SPMetadataRemoteUpdater _x64updater;
         // The run's source and destination webs and their connections: the program's web model and request manager (032).

@@ -180,13 +180,38 @@ namespace Pelvera.XPlica.Exporting
 
 namespace Pelvera.XPlica
 {
+    using System.Net;
+    using Pelvera.SharePoint.Remoting.RequestManagement;
+    using Pelvera.XPlica.Exporting.ProcessManagement;
+
     /// <summary>
     /// The runner that part 042 starts a task with (Pelvera.XPlica.TaskRunner); of it the first commit holds only the name,
-    /// and TaskRunnerCore.2 reads its nested MigrationState to record a feature's or web part page's migration. The class
-    /// itself (constructor, events) is not written yet: it is partial so that it is completed here.
+    /// and TaskRunnerCore.2 reads its nested MigrationState to record a feature's or web part page's migration. It is the
+    /// engine TaskRunnerCore under 042's name: its constructor takes the task and the sites' credentials and modes, and
+    /// RunTask(Boolean) runs the task by its name between the TaskStarted and TaskCompleted events, reporting each status
+    /// update as ProgressChanged.
     /// </summary>
-    public partial class TaskRunner
+    public partial class TaskRunner : TaskRunnerCore
     {
+        public TaskRunner(string taskName, string taskType, ICredentials sourceCredentials, ICredentials destinationCredentials,
+            SPAuthenticationMode sourceAuthenticationMode, SPAuthenticationMode destinationAuthenticationMode)
+            : base("", "", false, false, false, sourceCredentials, destinationCredentials, sourceAuthenticationMode,
+                  destinationAuthenticationMode, null, null)
+        {
+            _taskName = taskName;
+            _taskType = taskType;
+            TaskRunnerEventSource.StatusUpdated += (sender, e) => TaskRunnerEventSource.OnTaskRunnerProgressChange(GetProgress(e.Status));
+        }
+
+        public RunTaskResult RunTask(bool isScheduledRun)
+        {
+            TaskRunnerEventSource.OnTaskStarted(DomainUserName(sourceCredentials), DomainUserName(destinationCredentials),
+                XplicaConstantStrings.ConstStringProcessInTransition);
+            RunTaskResult result = RunTask(_taskName, isScheduledRun);
+            TaskRunnerEventSource.OnTaskCompleted(IsTaskCancelled);
+            return result;
+        }
+
         public enum MigrationState
         {
             Failure = -1,

@@ -142,7 +142,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return Pelvera.Windows.Application.Text.Cryptographer.AesEncrypt(PARITY_PASSPHRASE, PARITY_SALTVALUE, PARITY_INITVECTOR, PARITY_ITERATIONS, REQUEST_PARITY, PARITY_KEYSIZE);
         }
 
-        private static string DomainUserName(ICredentials credentials)
+        internal static string DomainUserName(ICredentials credentials)
         {
             NetworkCredential credential = credentials as NetworkCredential;
             if (credential == null || string.IsNullOrEmpty(credential.UserName))

@@ -480,6 +480,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public RunTaskResult RunTask(string taskName, Boolean isScheduledRun)
         {
             RunTaskResult runTaskResult = RunTaskResult.CantStart;
+            _taskName = taskName;
 
             try
             {
