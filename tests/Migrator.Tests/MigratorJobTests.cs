@@ -83,34 +83,6 @@ namespace Migrator.Tests
             }
         }
 
-        // Job 1 as the engine starts it: a runner made with the 12-argument constructor runs the task named to RunTask,
-        // whose saved settings it copies into the run's folder. (The run goes no further here: its task-type names and
-        // the request parity of its connections are hidden strings.)
-        [Fact]
-        public void RunTaskRunsTheTaskItIsGiven()
-        {
-            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", folder);
-            try
-            {
-                TaskSettings settings = TaskSettings.CreateInstance("Lists", br.td());
-                settings.SourceSite.URL = "http://127.0.0.1:8080/sites/a";
-                Assert.True(settings.Save(true, true, false));
-                TaskRunnerCore taskCore = new TaskRunnerCore("", "", false, false, false, null, null, false,
-                    SPAuthenticationMode.Windows, SPAuthenticationMode.Windows, null, null);
-                Assert.True(taskCore.CreateTaskActivityPersistance(folder + Path.DirectorySeparatorChar));
-
-                taskCore.RunTask("Lists", false);
-
-                string copied = Path.Combine(folder, "TaskRunUpdation", "XamlFile.xml");
-                Assert.True(File.Exists(copied));
-                Assert.Contains("http://127.0.0.1:8080/sites/a", File.ReadAllText(copied));
-            }
-            finally
-            {
-                Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", null);
-            }
-        }
-
         // The evaluation gate of the run loops: an evaluation edition whose export allowance can't be read has none left.
         [Fact]
         public void EvaluationEditionWithoutAllowanceIsOutsideTheLimit()

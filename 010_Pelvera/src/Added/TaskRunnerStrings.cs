@@ -761,7 +761,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public const string MetadataAdditionPreview = nameof(MetadataAdditionPreview);
         public const string MetadataOnlyMigration = nameof(MetadataOnlyMigration);
         public const string MetadataReimport = nameof(MetadataReimport);
-        public const string SharePointContentReimport = "REIMPORT_TASK_PREFIX" + DocumentMigration; // the re-import of a document migration: TaskRunner.21 names it by its re-import prefix (TaskRunner.REIMPORT_TASK_PREFIX) before the task's type
+        public const string SharePointContentReimport = TaskRunner.REIMPORT_TASK_PREFIX + DocumentMigration; // the re-import of a document migration: TaskRunner.21 names it by its re-import prefix (TaskRunner.REIMPORT_TASK_PREFIX) before the task's type
     }
     public static partial class ErrorLogNames
     {

@@ -378,7 +378,7 @@ namespace DocumentImport {
                         // This is a hard cast, so bo must hold a NetworkCredential here or the
                         // cast throws inside finally.
                         global::System.Net.NetworkCredential credential = (global::System.Net.NetworkCredential)bo;
-                        if (AppConfig2.NtfsOptions.qyTM0 == Pelvera.Dockit.NTFSMappingOptions.AssignFromMapping)
+                        if (AppConfig2.NtfsOptions.qyTM0 == Pelvera.DocKIT.NTFSMappingOptions.AssignFromMapping)
                         {
                             // Permissions are mapped only if the user is in a site group or passes
                             // jq. Otherwise a note naming the user is added to the message.

@@ -27,7 +27,6 @@ namespace DocumentImport
 	using Microsoft.Win32;
 	using Pelvera.DocKIT;
 	using Resources;
-	using Messages = Resources.Messages;
 	
 	public partial class ImportTask : AssignerBase, IImportHandler, ExportContracts.IColumnWriter, IAssignmentProvider
 	{
@@ -156,7 +155,7 @@ namespace DocumentImport
 			}
 		}
 		
-		private partial class FolderUploadRequest : IRequest, ICollectRequest, IViewCollectRequest, IWebCollectRequest, IListItemCollectRequest
+		private partial class FolderUploadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.__nf0dd661e32956137fd58a1ea, TaskModels.IRequestCallback
 		{
 			internal FolderUploadRequest(
 				ImportTask task,
@@ -180,7 +179,7 @@ namespace DocumentImport
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
-				this.viewQuery = new SPQuery();
+				this.viewQuery = new __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950();
 				// The query text depends on the server's version family. SPVO365 servers get the
 				// same query here and in FolderDownloadRequest; other servers get a different
 				// query for each request type.
@@ -225,7 +224,7 @@ namespace DocumentImport
 				get { return System.Guid.Empty; }
 			}
 		
-			public SPQuery ViewQuery
+			public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 ViewQuery
 			{
 				get { return viewQuery; }
 			}
@@ -240,9 +239,9 @@ namespace DocumentImport
 				get { return FHnhGZ; }
 			}
 			
-			public void OnCollect(RequestResult serverResult)
+			public void OnCollect(TaskModels.__nac89c6f4c3baaaebcfa10cd7 serverResult)
 			{
-				var list = (ListItemRequestResult)serverResult;
+				var list = (TaskModels.__nd9172e51a80f0712c934a77b)serverResult;
 				bool recoverCounter = true;
 				__n9571a7e38acef1757c493517.FileItem item = null;
 				try
@@ -326,7 +325,7 @@ namespace DocumentImport
 				get { return RequestResultType.QuerySucceed; }
 			}
 		
-			public void OnIgnore(RequestResult result)
+			public void OnIgnore(TaskModels.__nac89c6f4c3baaaebcfa10cd7 result)
 			{
 			}
 			
@@ -336,7 +335,7 @@ namespace DocumentImport
 			}
 		}
 				
-		private partial class FolderDownloadRequest : IRequest, ICollectRequest, IViewCollectRequest, IWebCollectRequest, IListItemCollectRequest
+		private partial class FolderDownloadRequest : TaskModels.NXEyb, TaskModels.uA5kPZ, TaskModels.dgJFgZ, TaskModels.__nf0dd661e32956137fd58a1ea, TaskModels.IRequestCallback
 		{
 			internal FolderDownloadRequest(
 				ImportTask task,
@@ -358,7 +357,7 @@ namespace DocumentImport
 				this.resultStream = this.task.ResultStream;
 				this.builtInColumnValues = builtInColumnValues;
 				
-				this.viewQuery = new SPQuery();
+				this.viewQuery = new __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950();
 				if (this.WpXGV.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SPVO365)
 				{
 					this.viewQuery.iNo03Z(Messages.ber());
@@ -398,7 +397,7 @@ namespace DocumentImport
 				get { return System.Guid.Empty; }
 			}
 		
-			public SPQuery ViewQuery
+			public __n9571a7e38acef1757c493517.__n0d77f28bb91e25be3b67b950 ViewQuery
 			{
 				get { return viewQuery; }
 			}
@@ -418,10 +417,10 @@ namespace DocumentImport
 				get { return K9P64Z; }
 			}
 		
-			public void OnCollect(RequestResult serverResult)
+			public void OnCollect(TaskModels.__nac89c6f4c3baaaebcfa10cd7 serverResult)
 			{
 				bool recoverCounter = true;
-				var list = (ListItemRequestResult)serverResult;
+				var list = (TaskModels.__nd9172e51a80f0712c934a77b)serverResult;
 
 				// Proceeds only when this check is true. FolderUploadRequest.OnCollect proceeds
 				// only when it is false.
@@ -507,7 +506,7 @@ namespace DocumentImport
 				get { return RequestResultType.QuerySucceed; }
 			}
 		
-			public void OnIgnore(RequestResult result)
+			public void OnIgnore(TaskModels.__nac89c6f4c3baaaebcfa10cd7 result)
 			{
 			}
 			

@@ -372,6 +372,12 @@ namespace Pelvera.XPlica.Exporting.SOM
             return Fetcher14().GetTermsByLabel(listGuid, fieldName, label, true, count);
         }
 
+        /// <summary>Creates the terms of the hierarchy below the parent term of the list's column (2010 service).</summary>
+        public XPlicaListManagement14.TermDetails AddTerms(Guid listGuid, string fieldName, Guid parentId, string termsHierarchy)
+        {
+            return Fetcher14().AddTerms(listGuid, fieldName, parentId, termsHierarchy);
+        }
+
         public string GetDropOffLibraryUrl(string webUrl)
         {
             return Fetcher14().GetDropOffLibraryUrl(webUrl);

@@ -266,6 +266,10 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement14
         [SoapDocumentMethod(Ns + "GetTermsByLabel", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public TermDetails[] GetTermsByLabel(Guid listGuid, string fieldName, string termLabel, bool exactMatch, int resultCollectionSize) { return (TermDetails[])Invoke("GetTermsByLabel", new object[] { listGuid, fieldName, termLabel, exactMatch, resultCollectionSize })[0]; }
 
+        [SoapHeader("SPMetadataFetcherHeaderValue")]
+        [SoapDocumentMethod(Ns + "AddTerms", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public TermDetails AddTerms(Guid listGuid, string fieldName, Guid parentID, string termsHierarchy) { return (TermDetails)Invoke("AddTerms", new object[] { listGuid, fieldName, parentID, termsHierarchy })[0]; }
+
         [SoapHeader("SPMetadataUpdaterHeaderValue")]
         [SoapDocumentMethod(Ns + "GetWebTemplate", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public string GetWebTemplate(string url, out string errorMessage) { object[] r = Invoke("GetWebTemplate", new object[] { url }); errorMessage = (string)r[1]; return (string)r[0]; }

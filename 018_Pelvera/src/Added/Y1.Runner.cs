@@ -91,7 +91,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     _actionStatusIndex = -4;
                     _actionResult = -7;
                     _actionRemarks = exception.Message;
-                    _actionStatus = "Failed";
+                    _actionStatus = MessageConstants.Error;
                     _entryFileErrors++;
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskRunnerCore : ImportFile", "ImportFileFromSource", exception.Message);
                 }

@@ -65,7 +65,7 @@ namespace d
         internal Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails rjzlR(Guid listId, string fieldName, Guid parentId, string path, out string message)
         {
             message = string.Empty;
-            Pelvera.XPlica.Exporting.XPlicaListManagement14.TermDetails[] created = { SPMetadataRemoteUpdaterRunnerExtensions.AddTerms(Updater, listId.ToString(), fieldName, parentId, path) };
+            Pelvera.XPlica.Exporting.XPlicaListManagement14.TermDetails[] created = { Updater.AddTerms(listId, fieldName, parentId, path) };
             return ToImporterTerms(created)[0];
         }
 

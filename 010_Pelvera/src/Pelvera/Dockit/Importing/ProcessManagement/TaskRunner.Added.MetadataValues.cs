@@ -51,21 +51,14 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     /// The server service's calls that the runner makes and that no operation of the server services (036/037) serves
     /// in that form: AddTerms by the web's URL (037's AddTerms takes the list's id; the runner's only caller,
     /// CreateUnavailableTermUsingWS, is called by nothing: the runner creates missing terms through the client library,
-    /// CreateUnavailableTermUsingRom), and GetPropertyID (the services only read a record by its encoded identifier,
-    /// GetLobRecordByID). Each gives the answer its caller treats as "nothing done".
+    /// CreateUnavailableTermUsingRom). It gives the answer its caller treats as "nothing done". (GetPropertyID is the
+    /// updater's own member, 018's SPMetadataRemoteUpdater.Runner.cs.)
     /// </summary>
     internal static class SPMetadataRemoteUpdaterRunnerExtensions
     {
         /// <summary>No term created: null.</summary>
         public static TermDetails AddTerms(this SPMetadataRemoteUpdater updater, string webUrl, string fieldName, Guid parentId, string termsHierarchy)
         {
-            return null;
-        }
-
-        /// <summary>No identifier found: null, with the reason in message.</summary>
-        public static LobSystemDetails GetPropertyID(this SPMetadataRemoteUpdater updater, string webUrl, string listId, string fieldName, string filter, string queryValue, out string message)
-        {
-            message = "The server service does not look up external-data identifiers by column value.";
             return null;
         }
     }

@@ -58,7 +58,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         private const string CREATED_ON = nameof(CREATED_ON);
         private const string InventoriesProcessed = nameof(InventoriesProcessed);
         /// <summary>Put in front of a task type to mark a re-import run of it (RunTask toggles it).</summary>
-        private const string REIMPORT_TASK_PREFIX = nameof(REIMPORT_TASK_PREFIX);
+        internal const string REIMPORT_TASK_PREFIX = nameof(REIMPORT_TASK_PREFIX);
         private const string TASK_CSV_NAME = nameof(TASK_CSV_NAME);
         private const string REIMPORT_CSV_NAME = nameof(REIMPORT_CSV_NAME);
         private const string ReimportSuccessfulFileName = nameof(ReimportSuccessfulFileName);
