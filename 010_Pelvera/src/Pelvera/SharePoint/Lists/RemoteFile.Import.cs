@@ -144,21 +144,7 @@ namespace Pelvera.SharePoint.Lists
                 return false;
             if (_stagedValues.Count == 0)
                 return true;
-            SP.ListItem item = File.ListItemAllFields;
-            foreach (KeyValuePair<string, string> pair in _stagedValues)
-            {
-                DateTimeKind kind;
-                DateTime date;
-                if (_stagedKinds.TryGetValue(pair.Key, out kind) && DateTime.TryParse(pair.Value, out date))
-                    item[pair.Key] = DateTime.SpecifyKind(date, kind);
-                else
-                    item[pair.Key] = pair.Value;
-            }
-            item.Update();
-            ClientContext.ExecuteQuery();
-            _stagedValues.Clear();
-            _stagedKinds.Clear();
-            ResetStatus();
+            WriteStagedValues(false, true);
             return true;
         }
 

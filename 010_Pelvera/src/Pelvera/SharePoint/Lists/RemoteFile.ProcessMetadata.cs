@@ -15,24 +15,7 @@ namespace Pelvera.SharePoint.Lists
         {
             if (_stagedValues.Count == 0)
                 return true;
-            SP.ListItem item = File.ListItemAllFields;
-            foreach (System.Collections.Generic.KeyValuePair<string, string> pair in _stagedValues)
-            {
-                System.DateTimeKind kind;
-                System.DateTime date;
-                if (_stagedKinds.TryGetValue(pair.Key, out kind) && System.DateTime.TryParse(pair.Value, out date))
-                    item[pair.Key] = System.DateTime.SpecifyKind(date, kind);
-                else
-                    item[pair.Key] = pair.Value;
-            }
-            if (createVersion)
-                item.Update();
-            else
-                item.UpdateOverwriteVersion();
-            ClientContext.ExecuteQuery();
-            _stagedValues.Clear();
-            _stagedKinds.Clear();
-            ResetStatus();
+            WriteStagedValues(false, createVersion);
             return true;
         }
 

@@ -186,28 +186,10 @@ namespace Pelvera.SharePoint.Lists
             folder.Files.Add(new SP.FileCreationInformation { ContentStream = content, Url = _serverRelativeUrl.Substring(cut + 1), Overwrite = overwrite });
             ClientContext.ExecuteQuery();
             ResetStatus();
+            // A staged value is set and otherwise ignored (SetMetaDataIgnore): one for a field the library does not have
+            // is left out.
             if (_stagedValues.Count > 0)
-            {
-                SP.ListItem item = File.ListItemAllFields;
-                foreach (System.Collections.Generic.KeyValuePair<string, string> pair in _stagedValues)
-                {
-                    // A staged value is set and otherwise ignored (SetMetaDataIgnore): one for a field the library
-                    // does not have is left out.
-                    if (!List.Fields.Any(field => string.Equals(field.InternalName, pair.Key, StringComparison.OrdinalIgnoreCase)))
-                        continue;
-                    DateTimeKind kind;
-                    DateTime date;
-                    if (_stagedKinds.TryGetValue(pair.Key, out kind) && DateTime.TryParse(pair.Value, out date))
-                        item[pair.Key] = DateTime.SpecifyKind(date, kind);
-                    else
-                        item[pair.Key] = pair.Value;
-                }
-                item.Update();
-                ClientContext.ExecuteQuery();
-                _stagedValues.Clear();
-                _stagedKinds.Clear();
-                ResetStatus();
-            }
+                WriteStagedValues(true, true);
             if (!keepCheckedOut && IsSPCheckedOut())
                 return CheckIn(comments);
             return true;
@@ -290,6 +272,33 @@ namespace Pelvera.SharePoint.Lists
             _serverRelativeUrl = newUrl;
             ResetStatus();
             return true;
+        }
+
+        /// <summary>Writes the field values staged for the file to its list item (as a new version when
+        /// <paramref name="createVersion"/>, else over the current one), leaving out, when
+        /// <paramref name="onlyListFields"/>, values for fields the library does not have; then forgets them.</summary>
+        private void WriteStagedValues(bool onlyListFields, bool createVersion)
+        {
+            SP.ListItem item = File.ListItemAllFields;
+            foreach (System.Collections.Generic.KeyValuePair<string, string> pair in _stagedValues)
+            {
+                if (onlyListFields && !List.Fields.Any(field => string.Equals(field.InternalName, pair.Key, StringComparison.OrdinalIgnoreCase)))
+                    continue;
+                DateTimeKind kind;
+                DateTime date;
+                if (_stagedKinds.TryGetValue(pair.Key, out kind) && DateTime.TryParse(pair.Value, out date))
+                    item[pair.Key] = DateTime.SpecifyKind(date, kind);
+                else
+                    item[pair.Key] = pair.Value;
+            }
+            if (createVersion)
+                item.Update();
+            else
+                item.UpdateOverwriteVersion();
+            ClientContext.ExecuteQuery();
+            _stagedValues.Clear();
+            _stagedKinds.Clear();
+            ResetStatus();
         }
     }
 }
