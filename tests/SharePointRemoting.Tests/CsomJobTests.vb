@@ -34,6 +34,17 @@ Public Class CsomJobTests
     End Sub
 
     <Fact>
+    Public Sub FolderFiles_OnASiteWithAGroupRoleAssignment_AreReadAndTheGroupResolvesByName()
+        Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
+        Dim files As List(Of String) = web.Lists(CsomSite.LibraryTitle).Root.Files.Cast(Of SPFile)().Select(Function(f) f.Name).ToList()
+
+        Assert.Contains("readme.txt", files)
+        Dim readers As SPUserGroup = web.UserGroupCollection(CsomSite.GroupTitle)
+        Assert.NotNull(readers)
+        Assert.Equal(CsomSite.Domain & "\" & CsomSite.Login, readers.Members.Cast(Of SharePointUser)().Single().LoginName)
+    End Sub
+
+    <Fact>
     Public Sub UploadedFile_IsReadBack()
         Dim web As SPWeb = _site.CreateManager().Connect(_site.SiteUrl)
         Dim library As SPList = web.Lists(CsomSite.LibraryTitle)

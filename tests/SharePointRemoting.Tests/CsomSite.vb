@@ -23,6 +23,7 @@ Public NotInheritable Class CsomSite
     Public Const Password As String = "alice-pw"
     Public Const LibraryTitle As String = "Shared Documents"
     Public Const ListTitle As String = "Tasks"
+    Public Const GroupTitle As String = "Readers"
 
     Private ReadOnly _server As StandInServer
     Private ReadOnly _previousRoot As String
@@ -67,6 +68,11 @@ Public NotInheritable Class CsomSite
             Dim second As ListItem = tasks.AddItem(New ListItemCreationInformation())
             second("Title") = "Review contract"
             second.Update()
+            Dim readers As Group = context.Web.SiteGroups.Add(New GroupCreationInformation With {.Title = GroupTitle})
+            readers.Users.AddUser(context.Web.CurrentUser)
+            Dim binding As New RoleDefinitionBindingCollection(context)
+            binding.Add(context.Web.RoleDefinitions.GetByName("Read"))
+            context.Web.RoleAssignments.Add(readers, binding)
             context.ExecuteQuery()
         End Using
     End Sub

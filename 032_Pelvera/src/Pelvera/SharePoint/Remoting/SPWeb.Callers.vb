@@ -27,14 +27,66 @@ Namespace Pelvera.SharePoint.Remoting
 
         Private Sub LoadSiteGroups()
             LoadSiteUserGroupTable()
+            ' The loader keeps the groups in m_siteUserGroups (client object model) or _groups (SOAP).
+            _siteGroups = If(Me.Version.Family >= SPVersionFamily.SharePoint2010, m_siteUserGroups, _groups)
         End Sub
 
         Private Sub LoadSiteUsers()
             LoadSiteUserTable()
         End Sub
 
+        ''' <summary>
+        ''' Fills the site's user and group table and its user and group collections from the site's
+        ''' users and groups: the client object model from SharePoint 2010 on, the UserGroup service
+        ''' before. A table already filled is kept unless a reload is asked for. The SPWeb files
+        ''' read the table under four names; each is pointed at it.
+        ''' </summary>
         Private Sub LoadSiteUserGroupTable(ByVal reload As Boolean)
-            LoadSiteUserGroupTable()
+            InitializeSiteUserGroupTable()
+            If reload OrElse _spSiteUserGroup Is Nothing OrElse _allSiteGroups Is Nothing Then
+                _SiteGroup.Clear()
+                myAllUsers = New SharePointUserCollection(Me)
+                myAllGrousp = New SPUserGroupCollection(Me)
+                Try
+                    If Me.Version.Family >= SPVersionFamily.SharePoint2010 Then
+                        Dim context As ClientContext = Me.RequestManager.CreateClientContext(Me.Url)
+                        context.Load(context.Web.SiteUsers)
+                        context.Load(context.Web.SiteGroups, Function(groups) groups.Include(Function(g) g.Id, Function(g) g.LoginName, Function(g) g.Title, Function(g) g.Description, Function(g) g.Owner))
+                        context.ExecuteQuery()
+                        For Each user As User In context.Web.SiteUsers
+                            myAllUsers.AddToCollection(New SharePointUser(Me, CStr(user.Id), user.Title, user.LoginName, user.IsSiteAdmin, String.Empty, user.Email, False))
+                        Next
+                        For Each group As Group In context.Web.SiteGroups
+                            myAllGrousp.AddToCollection(New SPUserGroup(Me, group, False))
+                        Next
+                    Else
+                        Using service As New UserGroupManagement.UserGroup()
+                            service.Url = HttpRequestManager.GetManagementUrl(Me.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
+                            service.Credentials = Me.RequestManager.Credentials
+                            Me.RequestManager.AssociateCredentialConfiguration(service, Me.Url)
+                            For Each user As XmlNode In service.GetUserCollectionFromSite().SelectNodes("//*[local-name()='User']")
+                                LoadAllUsers(user)
+                            Next
+                            For Each group As XmlNode In service.GetGroupCollectionFromSite().SelectNodes("//*[local-name()='Group']")
+                                LoadAllGroups(group)
+                            Next
+                        End Using
+                    End If
+                    For Each user As SharePointUser In myAllUsers
+                        _SiteGroup.AddUserGroupRow(CInt(user.ID), user.Name, user.LoginName, user.EmailId, If(user.IsDomainGroup, SPPrincipalType.ADGroup, SPPrincipalType.ADUser), -1, user.IsSiteAdmin, user.Notes)
+                    Next
+                    For Each group As SPUserGroup In myAllGrousp
+                        _SiteGroup.AddUserGroupRow(CInt(group.ID), group.Name, group.Name, String.Empty, SPPrincipalType.SharePointGroup, CInt(group.OwnerID), False, group.Description)
+                    Next
+                Catch ex As Exception
+                    Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadSiteUserGroupTable", Me.Url, ex.Message)
+                End Try
+                _allSiteUsers = myAllUsers
+                _allSiteGroups = myAllGrousp
+            End If
+            _spSiteUserGroup = _SiteGroup
+            _siteUserGroupTable = _SiteGroup
+            m_SiteUserGroup = _SiteGroup
         End Sub
 
         Private Function FindPermissionRoot(ByVal web As SPWeb) As SPWeb
