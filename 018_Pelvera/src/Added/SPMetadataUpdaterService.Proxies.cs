@@ -1,6 +1,6 @@
 // Client proxies of the program's own server service SPMetadataUpdaterService (parts 036: 2007, 037: 2010), in the form
 // wsdl.exe generates: SoapHttpClientProtocol, the SOAP headers as public fields, one method per operation that the
-// client SOM.SPMetadataRemoteUpdater calls (a 2013 server answers the same operations at its own address). The proxies
+// client SOM.SPMetadataRemoteUpdater (and 023's TermSetEnumerator) calls (a 2013 server answers the same operations at its own address). The proxies
 // are not in the first commit; their data types are (Added/XPlicaListManagement12.cs, Reference14/15.cs).
 using System;
 using System.Web.Services;
@@ -265,6 +265,10 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement14
         [SoapHeader("SPMetadataFetcherHeaderValue")]
         [SoapDocumentMethod(Ns + "GetTermsByLabel", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public TermDetails[] GetTermsByLabel(Guid listGuid, string fieldName, string termLabel, bool exactMatch, int resultCollectionSize) { return (TermDetails[])Invoke("GetTermsByLabel", new object[] { listGuid, fieldName, termLabel, exactMatch, resultCollectionSize })[0]; }
+
+        [SoapHeader("SPMetadataFetcherHeaderValue")]
+        [SoapDocumentMethod(Ns + "GetWssIdOfTerm", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public int GetWssIdOfTerm(Guid sspId, Guid termSetId, Guid termId) { return (int)Invoke("GetWssIdOfTerm", new object[] { sspId, termSetId, termId })[0]; }
 
         [SoapHeader("SPMetadataFetcherHeaderValue")]
         [SoapDocumentMethod(Ns + "AddTerms", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
