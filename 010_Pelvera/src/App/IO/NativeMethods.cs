@@ -31,14 +31,14 @@ namespace g
             GenericWrite = 0x40000000
         }
 
-        /// <summary>WIN32_FIND_DATA.</summary>
+        /// <summary>WIN32_FIND_DATA (the times and the short name under the names FileUtils reads them by).</summary>
         [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Unicode)]
         internal struct FileInformation
         {
             internal FileAttributes ln;
-            internal System.Runtime.InteropServices.ComTypes.FILETIME creationTime;
-            internal System.Runtime.InteropServices.ComTypes.FILETIME lastAccessTime;
-            internal System.Runtime.InteropServices.ComTypes.FILETIME lastWriteTime;
+            internal System.Runtime.InteropServices.ComTypes.FILETIME lo;
+            internal System.Runtime.InteropServices.ComTypes.FILETIME lp;
+            internal System.Runtime.InteropServices.ComTypes.FILETIME klsIE;
             internal int lq;
             internal int lr;
             internal int reserved0;
@@ -46,7 +46,7 @@ namespace g
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
             internal string lt;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 14)]
-            internal string alternateFileName;
+            internal string lu;
         }
 
         /// <summary>A find handle, closed with FindClose.</summary>
