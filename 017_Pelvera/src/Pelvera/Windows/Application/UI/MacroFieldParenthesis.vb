@@ -15,6 +15,12 @@ Namespace Pelvera.Windows.Application.UI
         ReuseExistingThreadAlways
         ' 022's DataFileViewerDialog names this one: like every value but ReuseExistingThreadAlways, a new thread.
         Asynchronous
+        ' The names that 039's dialogs use: UseExisting is ReuseExistingThreadAlways, the others a new thread.
+        UseExisting = ReuseExistingThreadAlways
+        BackgroundThread
+        ExternalThreadRequired
+        MainThread
+        WindowsAPICodePack
     End Enum
 
 End Namespace

@@ -61,7 +61,9 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that the bulk overwrite page uses.
             AppendVersion = Append,
             IgnoreVersion = Ignore,
-            OverWriteVersion = Overwrite
+            OverWriteVersion = Overwrite,
+            // The name that the export wizard's bulk import page uses.
+            Skip = Ignore
         }
     }
 }

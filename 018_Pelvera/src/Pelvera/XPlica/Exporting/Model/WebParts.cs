@@ -108,7 +108,10 @@ namespace Pelvera.XPlica.Exporting.Model
 		public enum WebPartOption
 		{
 			Include,
-			Ignore
+			Ignore,
+			// The names that the export wizard's web parts page uses.
+			IncludeAll = Include,
+			Exclude = Ignore
 		}
 
 		[XmlAttribute()]
