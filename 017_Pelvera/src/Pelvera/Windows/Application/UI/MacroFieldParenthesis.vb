@@ -20,6 +20,7 @@ Namespace Pelvera.Windows.Application.UI
         BackgroundThread
         ExternalThreadRequired
         MainThread
+        Separate
         WindowsAPICodePack
     End Enum
 

@@ -33,14 +33,14 @@ Public Class ListFilterConditionDialog
     ''' Committed rows in panel order. The pending row joins only on OK.
     ''' </summary>
     Private controlList As New List(Of ListFilterInfo)
-    Private _taskSettings As XPlica.Exporting.Model.RulePair
+    Private _taskSettings As RulePair
     Private _camlQuery As String = String.Empty
 
     ''' <summary>
     ''' settings is held by reference. OK writes the rules and flags straight into it; Cancel does
     ''' not touch it.
     ''' </summary>
-    Public Sub New(ByVal settings As XPlica.Exporting.Model.RulePair)
+    Public Sub New(ByVal settings As RulePair)
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         '       Sets the instance of "RulePair" object
