@@ -142,7 +142,7 @@ Public Class BulkDataFileViewerDialog
 
         Catch ex As Exception
             ' The error is logged, not rethrown, so loading stops at the failing row.
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(115, "ProcessStart@Ribbon", ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("115", "ProcessStart@Ribbon", ex.Message)
         Finally
             processStatusUpdater.OnProcessStatusUpdate("Loading ...", 100)
 
@@ -167,7 +167,7 @@ Public Class BulkDataFileViewerDialog
             End If
 
         Catch ex As Exception
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(109, "AddRow@FolderDisplayDialog", ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("109", "AddRow@FolderDisplayDialog", ex.Message)
         End Try
 
     End Sub
@@ -188,7 +188,7 @@ Public Class BulkDataFileViewerDialog
             contentGridView.Columns.Item(columnIndex).SortMode = DataGridViewColumnSortMode.NotSortable
 
         Catch ex As Exception
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(109, "AddColumn@FolderDisplayDialog", ex.Message, columnName, caption)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog("109", "AddColumn@FolderDisplayDialog", ex.Message, columnName, caption)
         End Try
 
     End Sub
