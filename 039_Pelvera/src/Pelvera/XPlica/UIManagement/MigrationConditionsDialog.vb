@@ -58,7 +58,7 @@ Public Class MigrationConditionsDialog
             InternalRule = internalName
         End Sub
 
-        Public Sub New(ByVal displayName As String, ByVal internalName As String, ByVal subRules As MetadataSubRules)
+        Public Sub New(ByVal displayName As String, ByVal internalName As String, ByVal subRules As Pelvera.XPlica.Exporting.Model.MetadataSubRules)
 
             DisplayRule = displayName
             InternalRule = internalName
@@ -225,7 +225,7 @@ Public Class MigrationConditionsDialog
                     ' holds the field, operator, value, type and relation needed to rebuild the
                     ' condition.
                     If Rule.subRuleInfo IsNot Nothing Then
-                        itemRule.SubRules = New MetadataSubRules(Rule.subRuleInfo.DisplayName, Rule.subRuleInfo.InternalName, Rule.subRuleInfo.RuleOperator, Rule.subRuleInfo.Value, Rule.subRuleInfo.Type, Rule.subRuleInfo.Relation)
+                        itemRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(Rule.subRuleInfo.DisplayName, Rule.subRuleInfo.InternalName, Rule.subRuleInfo.RuleOperator, Rule.subRuleInfo.Value, Rule.subRuleInfo.Type, Rule.subRuleInfo.Relation)
                     End If
 
                     _metadataRules.Add(itemRule)
@@ -239,7 +239,7 @@ Public Class MigrationConditionsDialog
                 For Each Rule As RuleInfo In RulesList.Items
                     itemRule = New MigrationRules(Rule.DisplayRule, Rule.InternalRule)
                     If Rule.subRuleInfo IsNot Nothing Then
-                        itemRule.SubRules = New MetadataSubRules(Rule.subRuleInfo.DisplayName, Rule.subRuleInfo.InternalName, Rule.subRuleInfo.RuleOperator, Rule.subRuleInfo.Value, Rule.subRuleInfo.Type, Rule.subRuleInfo.Relation)
+                        itemRule.SubRules = New Pelvera.XPlica.Exporting.Model.MetadataSubRules(Rule.subRuleInfo.DisplayName, Rule.subRuleInfo.InternalName, Rule.subRuleInfo.RuleOperator, Rule.subRuleInfo.Value, Rule.subRuleInfo.Type, Rule.subRuleInfo.Relation)
                     End If
                     _metadataRules.Add(itemRule)
                 Next

@@ -21,6 +21,7 @@ Namespace Pelvera.Windows.Application.UI
         ExternalThreadRequired
         MainThread
         Separate
+        Custom
         WindowsAPICodePack
     End Enum
 

@@ -5,6 +5,9 @@ namespace Pelvera.XPlica.Exporting.Model
         None,
         SinceLastMigration,
         SinceUpdate,
-        Changed
+        Changed,
+        // The modes that 039's incremental update settings dialog offers.
+        WhatsChanged,
+        TaskScheduler
     }
 }
