@@ -31,6 +31,11 @@ Namespace CredentialHelpers
             End Get
         End Property
 
+        ''' <summary>Splits DOMAIN\user or user@domain into its user and domain names.</summary>
+        Public Shared Function GetEncodedUserName(ByVal account As String, ByRef userName As String, ByRef domainName As String) As Boolean
+            Return Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(account, userName, domainName)
+        End Function
+
     End Class
 
 End Namespace

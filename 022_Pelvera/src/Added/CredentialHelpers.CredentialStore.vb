@@ -1,0 +1,39 @@
+' The list updater's stored credential profiles (CredentialHelpers.CredentialStore), missing from the first
+' commit and written from its callers (the credential dialogs and wizard pages): it hands on to the profile
+' store of part 016, Pelvera.DMS.ProfileManagerBase.
+Imports System.Net
+Imports Pelvera.DMS
+
+Namespace CredentialHelpers
+
+    Public NotInheritable Class CredentialStore
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>The network credential of the stored profile (the default credentials when there is none).</summary>
+        Public Shared Function GetCredentialForSpecifiedUser(ByVal profileName As String) As ICredentials
+            Return ProfileManagerBase.GetNetworkCredential(profileName)
+        End Function
+
+        Public Shared Function UserProfileExistsInToolCache(ByVal profileName As String) As Boolean
+            Return ProfileManagerBase.IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function AddUserCredential(ByVal profileName As String, ByVal password As String) As Boolean
+            Return ProfileManagerBase.AddProfile(profileName, password)
+        End Function
+
+        ''' <summary>Replaces the stored password of the profile.</summary>
+        Public Shared Function UpdateUsernamePassword(ByVal profileName As String, ByVal password As String) As Boolean
+            ProfileManagerBase.RemoveProfile(profileName)
+            Return ProfileManagerBase.AddProfile(profileName, password)
+        End Function
+
+        Public Shared Function GetAllStoredUserProfileName(ByVal sortAsListed As Boolean) As String()
+            Return ProfileManagerBase.GetProfiles(sortAsListed)
+        End Function
+
+    End Class
+
+End Namespace
