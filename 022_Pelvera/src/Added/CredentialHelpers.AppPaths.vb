@@ -36,6 +36,11 @@ Namespace CredentialHelpers
             Return Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(account, userName, domainName)
         End Function
 
+        ''' <summary>GetEncodedUserName under the name that the credential profile control calls.</summary>
+        Public Shared Function SplitCredential(ByVal account As String, ByRef userName As String, ByRef domainName As String) As Boolean
+            Return GetEncodedUserName(account, userName, domainName)
+        End Function
+
     End Class
 
 End Namespace

@@ -1,5 +1,5 @@
 ' The list updater's stored credential profiles (CredentialHelpers.CredentialStore), missing from the first
-' commit and written from its callers (the credential dialogs and wizard pages): it hands on to the profile
+' commit and written from its callers (the credential dialogs and controls): it hands on to the profile
 ' store of part 016, Pelvera.DMS.ProfileManagerBase.
 Imports System.Net
 Imports Pelvera.DMS
@@ -32,6 +32,19 @@ Namespace CredentialHelpers
 
         Public Shared Function GetAllStoredUserProfileName(ByVal sortAsListed As Boolean) As String()
             Return ProfileManagerBase.GetProfiles(sortAsListed)
+        End Function
+
+        ' The same three calls under the names that the credential profile control uses.
+        Public Shared Function ProfileName(ByVal profile As String) As Boolean
+            Return UserProfileExistsInToolCache(profile)
+        End Function
+
+        Public Shared Function GetProfileNetworkCredentials(ByVal profile As String) As ICredentials
+            Return GetCredentialForSpecifiedUser(profile)
+        End Function
+
+        Public Shared Function GetListOfCredentials(ByVal sortAsListed As Boolean) As String()
+            Return GetAllStoredUserProfileName(sortAsListed)
         End Function
 
     End Class
