@@ -15,6 +15,8 @@ Namespace Pelvera.Windows.Application.UI
         ReuseExistingThreadAlways
         ' 022's DataFileViewerDialog names this one: like every value but ReuseExistingThreadAlways, a new thread.
         Asynchronous
+        ' 022's data viewer dialog names the thread pool (ReuseExistingThreadAlways) a thread queue.
+        usethreadqueue = ReuseExistingThreadAlways
     End Enum
 
 End Namespace
