@@ -41,38 +41,21 @@ namespace Pelvera.SharePoint.Core.Extensions
 {
     public static partial class SoapExtension
     {
-        /// <summary>Serializes the refreshes of SOAP-bound contexts.</summary>
-        private static readonly ContextRefresherService Refresher = new ContextRefresherService();
-
         /// <summary>
-        /// Completes the task from an event-based call of a context-bound proxy. A failed call is
-        /// reissued once the context has been refreshed; otherwise the failure is handed on.
+        /// Completes the task from an event-based call of a context-bound proxy, through the first
+        /// commit's App.Helpers.AsyncHelpers.RunConfiguredAsync (a failed call is reissued after the
+        /// context is refreshed; otherwise the failure is handed on).
         /// </summary>
-        public static async Task TransferCompletion<T>(this TaskCompletionSource<T> tcs, AsyncCompletedEventArgs e,
+        public static Task TransferCompletion<T>(this SoapRequestCompletionSource<T> tcs, AsyncCompletedEventArgs e,
             ISoapRequestConfigurator configurator, Func<T> getResult, Action remove, Action retry)
         {
-            if (e.UserState != tcs)
-                return;
-            if (e.Error != null && !e.Cancelled && retry != null && configurator is ISoapWebRequestConfigurator web)
-            {
-                var source = tcs as SoapRequestCompletionSource<T>;
-                if (source == null || source.ReissueAttemptCount < 1)
-                {
-                    if (source != null)
-                        source.ReissueAttemptCount++;
-                    if (await Refresher.RefreshAsync(web, retry))
-                        return;
-                }
-            }
-            TransferCompletion(tcs, e, getResult, remove);
+            return App.Helpers.AsyncHelpers.RunConfiguredAsync(tcs, e, configurator, getResult, remove, retry);
         }
 
-        /// <summary>Refreshes the context behind the configurator; false when it can't be refreshed.</summary>
+        /// <summary>Refreshes the context behind the configurator (AsyncHelpers.RefreshSitesAsync).</summary>
         public static Task<bool> RefreshContextAsync(this ISoapRequestConfigurator configurator)
         {
-            if (configurator is ISoapWebRequestConfigurator web)
-                return Refresher.RefreshAsync(web);
-            return Task.FromResult(false);
+            return App.Helpers.AsyncHelpers.RefreshSitesAsync(configurator);
         }
     }
 }

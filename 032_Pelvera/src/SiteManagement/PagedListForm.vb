@@ -16,8 +16,8 @@ Partial Public Class PagedListForm
     ''' Matches ColumnHeaderCollection.Add(ColumnHeader), which returns the new column's index.
     ''' </summary>
     Private Delegate Function AddColumnHandler(ByVal header As System.Windows.Forms.ColumnHeader) As Integer
-    Public Sub AddItem(ByVal id As App.Lists.ItemKey, ByVal objArray() As Object)
-        Dim itm As New App.Lists.ListItem2(id)
+    Public Sub AddItem(ByVal id As Pelvera.SharePoint.Remoting.UI.SPTreeNode, ByVal objArray() As Object)
+        Dim itm As New Pelvera.SharePoint.Remoting.UI.SPListViewItem(id)
         Dim sItem As String
         For Each sItem In objArray
             itm.SubItems.Add(sItem)

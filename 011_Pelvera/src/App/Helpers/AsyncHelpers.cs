@@ -3,6 +3,8 @@ using System.Threading;
 using System.Threading.Tasks;
 using App.Principals;
 using Diagnostics2;
+using Pelvera.SharePoint.Core;
+using Pelvera.SharePoint.Core.Extensions;
 
 namespace App.Helpers
 {
@@ -12,9 +14,9 @@ namespace App.Helpers
         /// ایجاد منبع تسک
         /// </summary>
         /// <typeparam name="TResult">تایپ داده خواسته شده</typeparam>
-        public static RetryTaskSource<TResult> CreateCompletionSource<TResult>()
+        public static SoapRequestCompletionSource<TResult> CreateCompletionSource<TResult>()
         {
-            return new RetryTaskSource<TResult>();
+            return new SoapRequestCompletionSource<TResult>();
         }
 
         /// <summary>
@@ -22,7 +24,7 @@ namespace App.Helpers
         /// </summary>
         /// <param name="completion">منبع تسک</param>
         /// <param name="args">نتیجه اجرا شدن به صورت آماده</param>
-        public static async Task RunConfiguredAsync<T>(RetryTaskSource<T> completion, System.ComponentModel.AsyncCompletedEventArgs args, ISoapRequestConfigurator configurator, Func<T> resultFactory, Action onDone, Action retryAction)
+        public static async Task RunConfiguredAsync<T>(SoapRequestCompletionSource<T> completion, System.ComponentModel.AsyncCompletedEventArgs args, ISoapRequestConfigurator configurator, Func<T> resultFactory, Action onDone, Action retryAction)
         {
             // Only events raised for this completion source are handled; events belonging to other
             // calls are ignored and onDone is not run.
@@ -34,18 +36,18 @@ namespace App.Helpers
                 }
                 else if (args.Error != null)
                 {
-                    // Throttling-type errors are retried up to five times, with RetryCount going
+                    // Throttling-type errors are retried up to five times, with ReissueAttemptCount going
                     // from 0 to 5, before the error is passed on.
                     if (args.Error.Message.Contains(ResourceStrings.ezj()) || args.Error.Message.Contains(ResourceStrings.ezk()))
                     {
-                        if (completion.RetryCount <= 4 && retryAction != null)
+                        if (completion.ReissueAttemptCount <= 4 && retryAction != null)
                         {
                             LogHost.__n11f437edcd80159c3002a383().WriteError(Guid.Empty, ResourceStrings.ezh(), ResourceStrings.ezl(), new string[] { ResourceStrings.ezm(), args.Error.Message });
 
-                            completion.RetryCount++;
+                            completion.ReissueAttemptCount++;
                             // The wait grows in a straight line with the retry count: 80 s, 160 s,
                             // 240 s, 320 s, 400 s. This blocks the calling thread.
-                            Thread.Sleep(80 * completion.RetryCount * 1000);
+                            Thread.Sleep(80 * completion.ReissueAttemptCount * 1000);
 
                             retryAction.Invoke();
 
@@ -60,12 +62,12 @@ namespace App.Helpers
                     }
                     else
                     {
-                        // Any other error gets a single session refresh. RetryCount is raised
+                        // Any other error gets a single session refresh. ReissueAttemptCount is raised
                         // first so a second failure goes to the exception branch below.
-                        if (completion.RetryCount == 0)
+                        if (completion.ReissueAttemptCount == 0)
                         {
-                            completion.RetryCount++;
-                            if (await SharePointClient.GlobalRefresher.sj(configurator, retryAction))
+                            completion.ReissueAttemptCount++;
+                            if (await ClaimsContext.GlobalRefresher.RefreshAsync(configurator as ISoapWebRequestConfigurator, retryAction))
                             {
                                 // The refresher handled the retry, so the task is left open for
                                 // the next event.
@@ -103,7 +105,7 @@ namespace App.Helpers
             {
                 try
                 {
-                    return await SharePointClient.GlobalRefresher.sj(configurator);
+                    return await ClaimsContext.GlobalRefresher.RefreshAsync(configurator as ISoapWebRequestConfigurator);
                 }
                 catch (Exception e)
                 {

@@ -26,6 +26,18 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property Previous() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Previous", Culture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Next1() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Next1", Culture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
     End Module
 
 End Namespace

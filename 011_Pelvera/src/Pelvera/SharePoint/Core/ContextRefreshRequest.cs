@@ -22,7 +22,7 @@ namespace Pelvera.SharePoint.Core
             this.context = context;
             // The core context is captured now, so later changes on the refreshable context do not
             // alter this request.
-            this.coreContext = context.CoreContext;
+            this.coreContext = context?.CoreContext;
             this.reissueHandler = null;
             // One completion source per request; it can be completed only once, so each refresh
             // needs a new request.
@@ -32,7 +32,7 @@ namespace Pelvera.SharePoint.Core
         internal ContextRefreshRequest(IContextRefreshable context, Action reissueHandler)
         {
             this.context = context;
-            this.coreContext = context.CoreContext;
+            this.coreContext = context?.CoreContext;
             this.reissueHandler = reissueHandler;
             this.refreshResult = new TaskCompletionSource<bool>();
         }

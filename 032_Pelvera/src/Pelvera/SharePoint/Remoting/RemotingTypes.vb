@@ -189,22 +189,18 @@ End Namespace
 
 Namespace Pelvera.SharePoint.Remoting.UI
 
-    ''' <summary>List view column that knows how its values sort.</summary>
+    ''' <summary>List view column that knows how its values sort: the first commit's App.Lists.FieldColumnHeader
+    ''' under the name this version's list view calls.</summary>
     Public Class SPColumnHeader
-        Inherits ColumnHeader
-
-        Private ReadOnly _columnType As SPFieldType
+        Inherits App.Lists.FieldColumnHeader
 
         Public Sub New(ByVal text As String, ByVal width As Integer, ByVal columnType As SPFieldType)
-            MyBase.New()
-            Me.Text = text
-            Me.Width = width
-            _columnType = columnType
+            MyBase.New(text, width, columnType)
         End Sub
 
         Public ReadOnly Property ColumnType() As SPFieldType
             Get
-                Return _columnType
+                Return FieldType
             End Get
         End Property
 
