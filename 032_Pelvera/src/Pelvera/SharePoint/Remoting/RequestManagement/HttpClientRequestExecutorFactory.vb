@@ -50,7 +50,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 		End Sub
 
 		Public Sub AssociateCredentialConfiguration(clientProtocol As System.Web.Services.Protocols.SoapHttpClientProtocol)
-			m_SPWeb.RequestManager.AssociateCredentialConfiguration(clientProtocol)
+			m_SPWeb.RequestManager.AssociateCredentialConfiguration(clientProtocol, clientProtocol.Url)
 		End Sub
 
 		Public Overrides Function CreateWebRequestExecutor(context As ClientRuntimeContext, requestUrl As String) As WebRequestExecutor
