@@ -61,6 +61,22 @@ namespace SharePointCore.Tests
         }
 
         [Fact]
+        public async Task AFailedCallEndsTheTaskWithTheServerError()
+        {
+            // The completion goes through AsyncHelpers.RunConfiguredAsync: a proxy whose context can't
+            // be refreshed hands the server's fault on instead of reissuing the call.
+            using (var webs = site.Proxy<Webs>("Webs.asmx"))
+            {
+                XmlNode web = await webs.GetWebInformationAsync(".");
+                Assert.Contains("Test Site", web.OuterXml);
+
+                var failed = webs.GetWebInformationAsync("/sites/nosuch");
+                Assert.Same(failed, await Task.WhenAny(failed, Task.Delay(30000)));
+                await Assert.ThrowsAsync<System.Web.Services.Protocols.SoapException>(() => failed);
+            }
+        }
+
+        [Fact]
         public async Task ReadsDocumentsWithMetadataVersionsAttachmentsAndStream()
         {
             using (var lists = site.Proxy<Lists>("Lists.asmx"))
