@@ -1,4 +1,5 @@
 Imports App.SiteActivity
+Imports Pelvera.Dockit.UIManagement
 Imports Microsoft.SharePoint.Client.StandIn
 Imports Pelvera.Windows.Application.Logging
 
@@ -80,19 +81,19 @@ Public Class ProgramTests
         Dim service As New SiteActivityService()
 
         Assert.True(service.IsActive(siteUrl))
-        Dim activity As SiteActivityEntry = service.GetSiteActivity(siteUrl.ToUpperInvariant())
-        Assert.Equal(SiteStatus.Active, activity.Status)
+        Dim activity As FederatedSiteActivity = service.GetSiteActivity(siteUrl.ToUpperInvariant())
+        Assert.Equal(SiteStatus.PersistentConnectivity, activity.IsActive)
         Assert.Equal(siteUrl, activity.LoginUrl)
 
         Assert.False(service.IsActive("http://127.0.0.1:8181/sites/missing"))
-        Assert.Equal(SiteStatus.Inactive, service.GetSiteActivity("http://127.0.0.1:8181/sites/missing").Status)
+        Assert.Equal(SiteStatus.Inactive, service.GetSiteActivity("http://127.0.0.1:8181/sites/missing").IsActive)
         Assert.Equal(2, service.GetAllSiteActivities().Count)
 
         Assert.True(service.DeleteSiteActivity(siteUrl))
         Assert.False(service.DeleteSiteActivity(siteUrl))
-        Dim unknown As SiteActivityEntry = service.GetSiteActivity(siteUrl)
-        Assert.Equal(SiteStatus.Unknown, unknown.Status)
-        Assert.Equal(Date.MinValue, unknown.LastUpdated)
+        Dim unknown As FederatedSiteActivity = service.GetSiteActivity(siteUrl)
+        Assert.Equal(SiteStatus.NotYetVerified, unknown.IsActive)
+        Assert.Equal(Date.MinValue, unknown.VerifiedTimeUtc)
     End Sub
 
 End Class

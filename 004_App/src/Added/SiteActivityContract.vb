@@ -1,52 +1,7 @@
-' The site-activity service's WCF contract and data (missing from the first commit), written from
-' SiteActivityService: the operations it implements, the entry it keeps per site and the site states.
-Imports System.Runtime.Serialization
-Imports System.ServiceModel
-
+' Members of the site-activity service that its file calls and no file holds (missing from the first commit).
+' Its WCF contract is 027's ActivityExport.ISiteActivityService, with 027's FederatedSiteActivity and SiteStatus
+' as the entry it keeps per site.
 Namespace App.SiteActivity
-
-    <ServiceContract()>
-    Public Interface ISiteActivityService
-        <OperationContract()>
-        Function IsMounted() As Boolean
-        <OperationContract()>
-        Function Greetings() As String
-        <OperationContract()>
-        Function IsActive(ByVal siteUrl As String) As Boolean
-        <OperationContract()>
-        Function IsAlive(ByVal siteUrl As String, ByVal loginUrl As String) As Boolean
-        <OperationContract()>
-        Function GetSiteActivity(ByVal siteUrl As String) As SiteActivityEntry
-        <OperationContract()>
-        Function GetAllSiteActivities() As Dictionary(Of String, SiteActivityEntry)
-        <OperationContract()>
-        Function DeleteSiteActivity(ByVal siteUrl As String) As Boolean
-        <OperationContract()>
-        Function DeleteAllSiteActivities() As Boolean
-        <OperationContract()>
-        Function Close() As Boolean
-    End Interface
-
-    ''' <summary>The last known sign-in state of a site.</summary>
-    <DataContract()>
-    Public Class SiteActivityEntry
-        <DataMember()>
-        Public Property Status As SiteStatus
-        <DataMember()>
-        Public Property LastUpdated As DateTime
-        <DataMember()>
-        Public Property LoginUrl As String
-    End Class
-
-    <DataContract()>
-    Public Enum SiteStatus
-        <EnumMember()>
-        Unknown
-        <EnumMember()>
-        Active
-        <EnumMember()>
-        Inactive
-    End Enum
 
     ''' <summary>The service's log writer: the helper's error log.</summary>
     Friend NotInheritable Class Logger

@@ -6,6 +6,8 @@ Imports Pelvera.XPlica.UIManagement
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.SharePoint.Remoting.ObjectModel
+Imports Pelvera.Dockit.UIManagement
+Imports SiteStatus = Pelvera.Dockit.UIManagement.SiteStatus
 
 Namespace App.SiteActivity
 ''' <summary>
@@ -16,7 +18,7 @@ Namespace App.SiteActivity
 Public Class SiteActivityService
     Implements ISiteActivityService
 
-    Private _siteActivities As New Dictionary(Of String, SiteActivityEntry)
+    Private _siteActivities As New Dictionary(Of String, FederatedSiteActivity)
 
     Public Function IsMounted() As Boolean Implements ISiteActivityService.IsMounted
         Return True
@@ -43,10 +45,10 @@ Public Class SiteActivityService
 
                     ' LoginUrl is the context URL the proxy reports, which is not necessarily the
                     ' same text as siteUrl.
-                    _siteActivities(siteUrl.ToLower()) = New SiteActivityEntry() With
+                    _siteActivities(siteUrl.ToLower()) = New FederatedSiteActivity() With
                       {
-                         .Status = SiteStatus.Active,
-                         .LastUpdated = DateTime.UtcNow,
+                         .IsActive = SiteStatus.PersistentConnectivity,
+                         .VerifiedTimeUtc = DateTime.UtcNow,
                          .LoginUrl = objectModelProxy.GetContextUrl()
                       }
                     Logger.GetInstance().WriteToLog(ResourceTable.LoadTextAt734(), ResourceTable.LoadTextAt250(), objectModelProxy.GetContextUrl(), ResourceTable.LoadTextAt1230())
@@ -64,10 +66,10 @@ Public Class SiteActivityService
         End If
 
         If Not loggedIn Then
-            _siteActivities(siteUrl.ToLower()) = New SiteActivityEntry() With
+            _siteActivities(siteUrl.ToLower()) = New FederatedSiteActivity() With
             {
-                .Status = SiteStatus.Inactive,
-                .LastUpdated = DateTime.UtcNow
+                .IsActive = SiteStatus.Inactive,
+                .VerifiedTimeUtc = DateTime.UtcNow
             }
         End If
 
@@ -88,10 +90,10 @@ Public Class SiteActivityService
                 If proxy.IsLoggedIn(siteUrl, loginUrl) Then
                     loggedIn = True
 
-                    _siteActivities(siteUrl.ToLower()) = New SiteActivityEntry() With
+                    _siteActivities(siteUrl.ToLower()) = New FederatedSiteActivity() With
                       {
-                         .Status = SiteStatus.Active,
-                         .LastUpdated = DateTime.UtcNow,
+                         .IsActive = SiteStatus.PersistentConnectivity,
+                         .VerifiedTimeUtc = DateTime.UtcNow,
                          .LoginUrl = loginUrl
                       }
                     Logger.GetInstance().WriteToLog(ResourceTable.LoadTextAt734(), ResourceTable.LoadTextAt0(), siteUrl, ResourceTable.LoadTextAt4())
@@ -102,10 +104,10 @@ Public Class SiteActivityService
         End If
 
         If Not loggedIn Then
-            _siteActivities(siteUrl.ToLower()) = New SiteActivityEntry() With
+            _siteActivities(siteUrl.ToLower()) = New FederatedSiteActivity() With
             {
-                .Status = SiteStatus.Inactive,
-                .LastUpdated = DateTime.UtcNow,
+                .IsActive = SiteStatus.Inactive,
+                .VerifiedTimeUtc = DateTime.UtcNow,
                 .LoginUrl = loginUrl
             }
         End If
@@ -135,14 +137,14 @@ Public Class SiteActivityService
     End Function
 
     ''' <summary>
-    ''' A blank URL or a URL with no entry gives Unknown with LastUpdated = Date.MinValue, never
+    ''' A blank URL or a URL with no entry gives NotYetVerified with VerifiedTimeUtc = Date.MinValue, never
     ''' Nothing. This lets callers tell "never checked" apart from Inactive.
     ''' </summary>
-    Public Function GetSiteActivity(ByVal siteUrl As String) As SiteActivityEntry Implements ISiteActivityService.GetSiteActivity
-        Dim activity As New SiteActivityEntry() With
+    Public Function GetSiteActivity(ByVal siteUrl As String) As FederatedSiteActivity Implements ISiteActivityService.GetSiteActivity
+        Dim activity As New FederatedSiteActivity() With
         {
-           .Status = SiteStatus.Unknown,
-           .LastUpdated = Date.MinValue
+           .IsActive = SiteStatus.NotYetVerified,
+           .VerifiedTimeUtc = Date.MinValue
         }
 
         If Not String.IsNullOrWhiteSpace(siteUrl) Then
@@ -162,7 +164,7 @@ Public Class SiteActivityService
     ''' <summary>
     ''' Returns the dictionary field itself, not a copy.
     ''' </summary>
-    Public Function GetAllSiteActivities() As Dictionary(Of String, SiteActivityEntry) Implements ISiteActivityService.GetAllSiteActivities
+    Public Function GetAllSiteActivities() As Dictionary(Of String, FederatedSiteActivity) Implements ISiteActivityService.GetAllSiteActivities
         Return _siteActivities
     End Function
 
