@@ -63,4 +63,55 @@ Public Class TaskManagerWindowTests
         End Using
     End Sub
 
+    ''' <summary>Runs code on the first open dialog of a type once the window's command has shown it modally.</summary>
+    Private Shared Sub OnDialogShown(Of T As Form)(ByVal action As Action(Of T))
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms
+                                       If TypeOf open Is T AndAlso open.Visible Then
+                                           timer.Stop()
+                                           Try
+                                               action(CType(open, T))
+                                           Finally
+                                               open.Close()
+                                           End Try
+                                           Return
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+    End Sub
+
+    Private Shared Function FindControl(ByVal parent As Control, ByVal name As String) As Control
+        Return parent.Controls.Find(name, True)(0)
+    End Function
+
+    <Fact>
+    Public Sub ViewingARunOpensTheActivityLogDialogOnItAndItsNextButtonMovesToTheEarlierRun()
+        Using window As Tasks.MainForm = NewWindowWithRuns("08:00", "09:00", "10:00")
+            window.LogGrid.CurrentCell = window.LogGrid.Rows(2).Cells(1)
+            Dim shownStart As String = Nothing
+            Dim shownRemarks As String = Nothing
+            Dim startAfterNext As String = Nothing
+            OnDialogShown(Of SharePointConnection.ActivityLogDialog)(
+                Sub(dialog)
+                    ' The dialog fills its header when it is first activated; under Xvfb no window manager
+                    ' activates it, so the activation is raised here.
+                    GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dialog, New Object() {EventArgs.Empty})
+                    shownStart = FindControl(dialog, "txtStartTime").Text
+                    shownRemarks = FindControl(dialog, "txtRemarks").Text
+                    CType(FindControl(dialog, "cmdNext"), Button).PerformClick()
+                    startAfterNext = FindControl(dialog, "txtStartTime").Text
+                End Sub)
+
+            window.DoAction(Tasks.Resources2.Action06())
+
+            Assert.Equal("10:00", shownStart)
+            Assert.Equal("remarks 10:00", shownRemarks)
+            Assert.Equal("09:00", startAfterNext)
+            ' The dialog marks the run it showed as read: its row is no longer bold.
+            Assert.False(window.LogGrid.Rows(1).InheritedStyle.Font.Bold)
+        End Using
+    End Sub
+
 End Class

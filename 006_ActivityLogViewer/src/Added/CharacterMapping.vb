@@ -78,7 +78,7 @@ Namespace App.Dialogs
 
         Private Shared ReadOnly Property StoreFile() As String
             Get
-                Return Path.Combine(Core.AppSession.GetAppDataFolder(), StringTable.CharacterMappingFileName())
+                Return Path.Combine(Global.Core.AppSession.GetAppDataFolder(), StringTable.CharacterMappingFileName())
             End Get
         End Property
 

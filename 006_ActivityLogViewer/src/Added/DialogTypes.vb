@@ -24,7 +24,7 @@ Namespace Setup
             Return AppDomain.CurrentDomain.BaseDirectory
         End Function
         Public Shared Function ProgramDataCalculater() As String
-            Return Core.AppSession.GetCommonAppDataPath()
+            Return Global.Core.AppSession.GetCommonAppDataPath()
         End Function
     End Class
 End Namespace
@@ -43,7 +43,7 @@ Namespace App.Dialogs
         Public Sub AgreementHeader()
             Text = Pelvera.Windows.Application.Usage.Product.FullName
             Dim file As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, StringTable.AgreementFileName())
-            If IO.File.Exists(file) Then agreementText.LoadFile(file)
+            If System.IO.File.Exists(file) Then agreementText.LoadFile(file)
         End Sub
     End Class
 
@@ -57,7 +57,7 @@ Namespace App.Dialogs
 
         Private Shared ReadOnly Property SettingsFile() As String
             Get
-                Return Path.Combine(Core.AppSession.GetAppDataFolder(), StringTable.SettingsFileName())
+                Return Path.Combine(Global.Core.AppSession.GetAppDataFolder(), StringTable.SettingsFileName())
             End Get
         End Property
 

@@ -74,33 +74,9 @@ End Namespace
 Namespace Filters
     Public Class DefaultStatusOptions
     End Class
-
-    ''' <summary>Shows an activity log read by a LoaderLogViewer.</summary>
-    Public Class ActivityLogViewerDialog
-        Inherits Dialogs.ActivityLogViewerDialog
-        Public Sub New(ByVal controller As Core.IActionHost, ByVal viewer As Core.ILogViewer)
-            MyBase.New(controller, viewer)
-        End Sub
-    End Class
 End Namespace
 
 Namespace Dialogs
-    ''' <summary>Shows the entry of an activity log that the controller points at.</summary>
-    Public Class ActivityLogViewerDialog
-        Inherits Form
-
-        Protected ReadOnly Controller As Core.IActionHost
-        Protected ReadOnly Viewer As Core.ILogViewer
-
-        Public Sub New(ByVal controller As Core.IActionHost, ByVal viewer As Core.ILogViewer)
-            Me.Controller = controller
-            Me.Viewer = viewer
-            Dim details As New TextBox With {.Multiline = True, .ReadOnly = True, .Dock = DockStyle.Fill}
-            details.Text = String.Join(Environment.NewLine, controller.StartTime, controller.EndTime, controller.ElapsedTime, controller.Remarks)
-            Controls.Add(details)
-        End Sub
-    End Class
-
     Public NotInheritable Class AboutDialog
         Private Sub New()
         End Sub
@@ -115,6 +91,7 @@ End Namespace
 Namespace Legacy
     ''' <summary>Reads an activity log of the older format.</summary>
     Public Class LegacyLogViewer
+        Inherits AppEnvironmentHost.FormBase
         Implements Core.ILogViewer
     End Class
 
@@ -129,6 +106,7 @@ End Namespace
 Namespace Loaders
     ''' <summary>Reads an activity log of the current format.</summary>
     Public Class LoaderLogViewer
+        Inherits AppEnvironmentHost.FormBase
         Implements Core.ILogViewer
     End Class
 End Namespace

@@ -206,11 +206,11 @@ Namespace Tasks
             ' The dialog is chosen by the viewer's runtime type. Any other viewer type opens no
             ' dialog.
             If TypeOf viewer Is Legacy.LegacyLogViewer Then
-                Dim dialog As New Dialogs.ActivityLogViewerDialog(controller, viewer)
+                Dim dialog As New SharePointConnection.ActivityLogDialog(controller, viewer)
                 dialog.ShowDialog(Me)
                 dialog = Nothing
             ElseIf TypeOf viewer Is Loaders.LoaderLogViewer Then
-                Dim viewerDialog As New Filters.ActivityLogViewerDialog(controller, viewer)
+                Dim viewerDialog As New SharePointConnection.ActivityLogDialog(controller, viewer)
                 viewerDialog.ShowDialog(Me)
                 viewerDialog = Nothing
             End If

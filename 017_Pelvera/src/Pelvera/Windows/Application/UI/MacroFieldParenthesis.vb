@@ -15,6 +15,8 @@ Namespace Pelvera.Windows.Application.UI
         ReuseExistingThreadAlways
         ' 022's DataFileViewerDialog names this one: like every value but ReuseExistingThreadAlways, a new thread.
         Asynchronous
+        ' 027's ActivityLogDialog names this one for its load and save.
+        UIThread
     End Enum
 
 End Namespace
