@@ -1,7 +1,14 @@
 ' String table of part 027: the file leaves it out. Per BUILD.md each member returns its own name (placeholder).
 
+Namespace Pelvera.Dockit.UIManagement
 Partial Public NotInheritable Class Languages
     Public NotInheritable Class Strings
+        Public Shared Function [FUNCTION_DETAILS_STARTDATE](ParamArray args As Object()) As String
+            Return NameOf([FUNCTION_DETAILS_STARTDATE])
+        End Function
+        Public Shared Function [FUNCTION_DETAILS_VALUE](ParamArray args As Object()) As String
+            Return NameOf([FUNCTION_DETAILS_VALUE])
+        End Function
         Public Shared Function [FUNCTION_DETAILS_DATEADD](ParamArray args As Object()) As String
             Return NameOf([FUNCTION_DETAILS_DATEADD])
         End Function
@@ -199,3 +206,4 @@ Partial Public NotInheritable Class Languages
         End Function
     End Class
 End Class
+End Namespace

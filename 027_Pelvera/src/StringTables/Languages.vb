@@ -1,5 +1,6 @@
 ' String table of part 027: the file leaves it out. Per BUILD.md each member returns its own name (placeholder).
 
+Namespace Pelvera.Dockit.UIManagement
 Partial Public NotInheritable Class Languages
     Public NotInheritable Class English
         Public Shared Function [FUNCTION_DATATYPE_DATE](ParamArray args As Object()) As String
@@ -82,3 +83,4 @@ Partial Public NotInheritable Class Languages
         End Function
     End Class
 End Class
+End Namespace
