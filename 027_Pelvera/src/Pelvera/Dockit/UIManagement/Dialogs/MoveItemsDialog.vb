@@ -357,9 +357,9 @@ Public Class MoveItemsDialog
         ' eventSource can still be Nothing here if the runner failed to construct and no source
         ' was assigned. The resulting exception is logged like any other.
         Try
-            If result = Dockit.Importing.ProcessManagement.MoveProcessResult.CanceledResult Then
+            If result = Dockit.Importing.ProcessManagement.MoveProcessResult.Terminated Then
                 eventSource.OnTaskRunnerStatusUpdate(STR.agw(), String.Empty, String.Empty, 100, 0, "", "", "", "")
-            ElseIf result = Dockit.Importing.ProcessManagement.MoveProcessResult.CompleteResult Then
+            ElseIf result = Dockit.Importing.ProcessManagement.MoveProcessResult.Complete Then
                 eventSource.OnTaskRunnerStatusUpdate(STR.aka(), String.Empty, String.Empty, 100, 0, "", "", "", "")
             Else
                 eventSource.OnTaskRunnerStatusUpdate("", String.Empty, String.Empty, 100, 0, "", "", "", "")

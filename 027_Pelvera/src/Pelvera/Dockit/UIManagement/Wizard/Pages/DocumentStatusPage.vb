@@ -88,7 +88,7 @@ Friend Class DocumentStatusPage
             macroDialog.CanResultBeEmpty = True
             macroDialog.Text = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.cmu
             macroDialog.SetMacroHeaderTitle(Global.Pelvera.Dockit.UIManagement.Dialogs.bo.cmv, Global.Pelvera.Dockit.UIManagement.Dialogs.bo.cmw)
-            macroDialog.MacroBraceStyle = Pelvera.Windows.Application.UI.MacroFieldParenthesis.Braces
+            macroDialog.MacroBraceStyle = Pelvera.Windows.Application.UI.MacroFieldParenthesis.FlowerBraces
             ' On cancel the existing comment text is kept.
             If (macroDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
                 CheckInCommentsTextBox.Text = macroDialog.Result
