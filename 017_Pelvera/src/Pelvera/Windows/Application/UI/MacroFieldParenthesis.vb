@@ -25,6 +25,8 @@ Namespace Pelvera.Windows.Application.UI
         WindowsAPICodePack
         ' 022's data viewer dialog names the thread pool (ReuseExistingThreadAlways) a thread queue.
         usethreadqueue = ReuseExistingThreadAlways
+        ' 027's ActivityLogDialog names this one for its load and save.
+        UIThread
     End Enum
 
 End Namespace
