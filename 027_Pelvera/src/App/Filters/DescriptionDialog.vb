@@ -1,6 +1,8 @@
 Namespace App.Filters
 Partial Friend Class DescriptionDialog
 
+    Private components As System.ComponentModel.IContainer
+
     ''' <summary>
     ''' Label text is read from this class's resources during InitializeComponent.
     ''' </summary>

@@ -1,6 +1,8 @@
 Namespace App.Filters
 Partial Friend Class DescriptionForm
 
+    Private components As System.ComponentModel.IContainer
+
     ''' <summary>
     ''' Any code using DescriptionLabel must follow InitializeComponent, which creates it.
     ''' </summary>
