@@ -45,3 +45,99 @@ Namespace My.Resources
         End Property
     End Module
 End Namespace
+
+Namespace My.Resources
+    ''' <summary>String resources of the credential-profile dialog (ProfileDialog), not in the resource file.</summary>
+    Friend Module ProfileDialogResources
+        Friend ReadOnly Property InvalidUser() As String
+            Get
+                Return NameOf(InvalidUser)
+            End Get
+        End Property
+        Friend ReadOnly Property ProfileScheduleText() As String
+            Get
+                Return NameOf(ProfileScheduleText)
+            End Get
+        End Property
+        Friend ReadOnly Property ProfileAlreadyExists1() As String
+            Get
+                Return NameOf(ProfileAlreadyExists1)
+            End Get
+        End Property
+        Friend ReadOnly Property ProfileAlreadyExists2() As String
+            Get
+                Return NameOf(ProfileAlreadyExists2)
+            End Get
+        End Property
+        Friend ReadOnly Property ProfileDialog() As String
+            Get
+                Return NameOf(ProfileDialog)
+            End Get
+        End Property
+        Friend ReadOnly Property AddProfileFunction() As String
+            Get
+                Return NameOf(AddProfileFunction)
+            End Get
+        End Property
+        Friend ReadOnly Property UserNameErrorMessage() As String
+            Get
+                Return NameOf(UserNameErrorMessage)
+            End Get
+        End Property
+        Friend ReadOnly Property EnterPasswordInfo() As String
+            Get
+                Return NameOf(EnterPasswordInfo)
+            End Get
+        End Property
+        Friend ReadOnly Property PasswordMatch() As String
+            Get
+                Return NameOf(PasswordMatch)
+            End Get
+        End Property
+    End Module
+
+    ''' <summary>String resources of the save-template dialog (SaveTemplateDialog), not in the resource file.</summary>
+    Friend Module TemplateDialogResources
+        Friend ReadOnly Property TEMPLATENAME_VALIDATIONERROR() As String
+            Get
+                Return NameOf(TEMPLATENAME_VALIDATIONERROR)
+            End Get
+        End Property
+        Friend ReadOnly Property MseasyTitle() As String
+            Get
+                Return NameOf(MseasyTitle)
+            End Get
+        End Property
+        Friend ReadOnly Property TEMPLATELENGTH_VALIDATION() As String
+            Get
+                Return NameOf(TEMPLATELENGTH_VALIDATION)
+            End Get
+        End Property
+        Friend ReadOnly Property INVALIDFILENAME() As String
+            Get
+                Return NameOf(INVALIDFILENAME)
+            End Get
+        End Property
+        Friend ReadOnly Property DUPLICATENAME_ERROR() As String
+            Get
+                Return NameOf(DUPLICATENAME_ERROR)
+            End Get
+        End Property
+        Friend ReadOnly Property SUFFIX() As String
+            Get
+                Return NameOf(SUFFIX)
+            End Get
+        End Property
+    End Module
+End Namespace
+
+Namespace Pelvera.Dockit.UIManagement.Extensions
+    ''' <summary>Names that the copy-template dialog (CopyTemplateDialog) checks and logs under.</summary>
+    Public Module TemplateConstants
+        ' The default template's name: SaveTemplateDialog rejects the same name as the literal "Default".
+        Public Const IMPORTSETTING_TEMPLATETEXT_DEFAULTTEMPLATE As String = "Default"
+        Public Const IMPORTSETTING_PRIVATETEMPLATETEXT_DEFAULTTEMPLATE As String = "IMPORTSETTING_PRIVATETEMPLATETEXT_DEFAULTTEMPLATE"
+        Public Const LOG_COMPONENT_DIALOG_COPY_TEMPLATE As String = "LOG_COMPONENT_DIALOG_COPY_TEMPLATE"
+        Public Const SEV_FAILED_TO_COPY_DESTINATION_TEMPLATE_IMPORT As String = "SEV_FAILED_TO_COPY_DESTINATION_TEMPLATE_IMPORT"
+    End Module
+End Namespace

@@ -16,7 +16,7 @@ namespace Pelvera.DocKIT.Controls
 {
     [Serializable]
     [XmlType("MappingSettings", Namespace = @"http://schemas.product.example/DocKIT2010/mappingsettings/")]
-    public class MappingSettings : MappingBase
+    public partial class MappingSettings : MappingBase
     {
         [XmlIgnore]
         public MappingColumns MappingColumns = new MappingColumns();

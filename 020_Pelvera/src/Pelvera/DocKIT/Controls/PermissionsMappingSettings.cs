@@ -15,7 +15,7 @@ namespace Pelvera.DocKIT.Controls {
   /// </summary>
   [Serializable()]
   [System.Xml.Serialization.XmlType("PermissionsMappingSettings", Namespace = "http://schemas.pelvera.com/DocKIT2010/permissionsmappingsettings/")]
-  public class PermissionsMappingSettings : MappingBase {
+  public partial class PermissionsMappingSettings : MappingBase {
 
     #region Fields
 

@@ -72,7 +72,7 @@ namespace Pelvera.DMS.Controls
     /// A column mapping template, stored as a file of its own under the column mapping templates folder
     /// (Pelvera.DocKIT.MappingBase.MappingSettingsFile) and named by the task that uses it.
     /// </summary>
-    public class MappingSettings : Pelvera.DocKIT.MappingBase
+    public partial class MappingSettings : Pelvera.DocKIT.MappingBase
     {
         public MetadataSettings MetadataSettings = new MetadataSettings();
         public ColumnMapping ColumnMapping = new ColumnMapping();
