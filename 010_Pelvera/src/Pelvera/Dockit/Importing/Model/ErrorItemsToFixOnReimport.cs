@@ -2,9 +2,27 @@ namespace Pelvera.Dockit.Importing.Model
 {
     /// <summary>
     /// Items whose errors are to be fixed on a re-import (TaskSettings.ErrorReimportItems). The settings
-    /// never fill it (PopulateErrorItemsToFixOnReimport does nothing) and no caller reads a member of it.
+    /// never fill it (PopulateErrorItemsToFixOnReimport does nothing); 027's SelectFailedItemsDialog reads
+    /// and marks its rows, by the columns below.
     /// </summary>
     public class ErrorItemsToFixOnReimport
     {
+        private readonly System.Data.DataTable _table = CreateTable();
+
+        public System.Data.DataTable ErrorItemsToFixOnReimportTable
+        {
+            get { return _table; }
+        }
+
+        private static System.Data.DataTable CreateTable()
+        {
+            var table = new System.Data.DataTable("ErrorItemsToFixOnReimport");
+            table.Columns.Add("FixErrorItem", typeof(bool));
+            foreach (string column in new[] { "SourceIndex", "SharePointItemType", "Destination", "SharePointDistinationList", "SharePointItemID", "Version", "Remarks", "Status" })
+                table.Columns.Add(column, typeof(string));
+            // Rows are found by source index and item type (by destination alone for libraries and folders).
+            table.PrimaryKey = new[] { table.Columns["SourceIndex"], table.Columns["SharePointItemType"] };
+            return table;
+        }
     }
 }

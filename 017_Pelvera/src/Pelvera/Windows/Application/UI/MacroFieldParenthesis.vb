@@ -15,8 +15,9 @@ Namespace Pelvera.Windows.Application.UI
         ReuseExistingThreadAlways
         ' 022's DataFileViewerDialog names this one: like every value but ReuseExistingThreadAlways, a new thread.
         Asynchronous
-        ' 027's ActivityLogDialog names this one for its load and save.
+        ' 027's ActivityLogDialog names this one for its load and save, its SelectFailedItemsDialog the next.
         UIThread
+        FilteringOfImportTasks
     End Enum
 
 End Namespace
