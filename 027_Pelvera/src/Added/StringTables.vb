@@ -141,3 +141,11 @@ Namespace Pelvera.Dockit.UIManagement.Extensions
         Public Const SEV_FAILED_TO_COPY_DESTINATION_TEMPLATE_IMPORT As String = "SEV_FAILED_TO_COPY_DESTINATION_TEMPLATE_IMPORT"
     End Module
 End Namespace
+
+Namespace My.Resources
+    Public NotInheritable Class GeneralResouce
+        Public Shared Function ExceptionLogTag() As String
+            Return NameOf(ExceptionLogTag)
+        End Function
+    End Class
+End Namespace

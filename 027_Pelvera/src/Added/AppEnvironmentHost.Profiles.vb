@@ -1,0 +1,68 @@
+' The stored credential profiles as the other version's credential screens (SharePointConnection.CredentialManagerForm,
+' RunAsDialog, CredentialsForm) call them, missing from the first commit: the same store as 016's
+' Pelvera.DMS.ProfileManagerBase (the fullest copy), under the names and hashed names these files use.
+Imports System.Net
+
+Namespace AppEnvironmentHost
+
+    Public Class ProfileHelper
+        Inherits Pelvera.DMS.ProfileManagerBase
+
+        ''' <summary>The names of the stored profiles.</summary>
+        Public Shared Function GetUserNames(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
+        ''' <summary>The names of the stored profiles (CredentialsForm's list).</summary>
+        Public Shared Function __n9326507cb5b36068b7c4efee(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
+        ''' <summary>Stores a new profile for the user name with its password; False when it can't be stored.</summary>
+        Public Shared Function qnUIxZ(ByVal userName As String, ByVal password As String) As Boolean
+            Return AddProfile(userName, password)
+        End Function
+
+        ''' <summary>The network credential of a stored profile.</summary>
+        Public Shared Function __n09be94e686474b4080022170(ByVal profileName As String) As ICredentials
+            Return GetNetworkCredential(profileName)
+        End Function
+
+        ''' <summary>True when a profile of that name is stored.</summary>
+        Public Shared Function __n64860a891997523dc3945f89(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
+    End Class
+
+    Partial Public NotInheritable Class CredentialLookup
+        ''' <summary>Splits a profile's user name into account and domain (DOMAIN\account).</summary>
+        Public Shared Function J9x9u(ByVal profileName As String, ByRef accountName As String, ByRef domain As String) As Boolean
+            Return Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(profileName, accountName, domain)
+        End Function
+    End Class
+
+End Namespace
+
+Namespace Pelvera.Windows.Management
+
+    Public Enum StoredCredentialType
+        Generic
+        Enterprise
+    End Enum
+
+    ''' <summary>A credential kept in the credential store by its name: the profiles' store.</summary>
+    Public NotInheritable Class StoredCredential
+        Private Sub New()
+        End Sub
+
+        Public Shared Function Exists(ByVal name As String, ByVal type As StoredCredentialType) As Boolean
+            Return Pelvera.DMS.ProfileManagerBase.IsProfileExists(name)
+        End Function
+
+        Public Shared Function Delete(ByVal name As String, ByVal type As StoredCredentialType) As Boolean
+            Return Pelvera.DMS.ProfileManagerBase.RemoveProfile(name)
+        End Function
+    End Class
+
+End Namespace
