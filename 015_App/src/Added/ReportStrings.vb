@@ -2575,5 +2575,53 @@ Friend NotInheritable Class ReportStrings
         Return NameOf(Ө)
     End Function
 
+    Friend Shared Function djm() As String
+        Return NameOf(djm)
+    End Function
+    Friend Shared Function djq() As String
+        Return NameOf(djq)
+    End Function
+    Friend Shared Function ech() As String
+        Return NameOf(ech)
+    End Function
+    Friend Shared Function gap() As String
+        Return NameOf(gap)
+    End Function
+    Friend Shared Function gaq() As String
+        Return NameOf(gaq)
+    End Function
+    Friend Shared Function gar() As String
+        Return NameOf(gar)
+    End Function
+    Friend Shared Function gas() As String
+        Return NameOf(gas)
+    End Function
+    Friend Shared Function gat() As String
+        Return NameOf(gat)
+    End Function
+    Friend Shared Function gau() As String
+        Return NameOf(gau)
+    End Function
+    Friend Shared Function gav() As String
+        Return NameOf(gav)
+    End Function
+    Friend Shared Function gaw() As String
+        Return NameOf(gaw)
+    End Function
+    Friend Shared Function gax() As String
+        Return NameOf(gax)
+    End Function
+    Friend Shared Function gay() As String
+        Return NameOf(gay)
+    End Function
+    Friend Shared Function gaz() As String
+        Return NameOf(gaz)
+    End Function
+    Friend Shared Function gba() As String
+        Return NameOf(gba)
+    End Function
+    Friend Shared Function gbb() As String
+        Return NameOf(gbb)
+    End Function
 End Class
 End Namespace

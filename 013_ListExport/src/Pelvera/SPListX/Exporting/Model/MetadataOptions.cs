@@ -218,7 +218,9 @@ namespace Pelvera.SPListX.Exporting.Model
 
             SelectedColumns = ExportSelected,
 
-            DefaultColumnsExceptPermission = 4
+            DefaultColumnsExceptPermission = 4,
+            // 015's wizard page resets the columns to this default (the field's initial value).
+            ListFormsOnly = ExportAllUserDefined
 
         }
 

@@ -1,0 +1,12 @@
+' The navigator that the list exporter's wizard pages read their task from (the pages cast their
+' Navigator to it), written from those pages; the export task navigators hold the task.
+Imports Pelvera.SPListX.Exporting.Model
+
+Namespace ActivityReports
+
+    ''' <summary>The wizard navigator whose pages all edit one task's settings.</summary>
+    Public Interface ExportNavigator
+        Property TaskSettings As TaskSettings
+    End Interface
+
+End Namespace
