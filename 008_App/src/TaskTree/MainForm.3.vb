@@ -327,7 +327,7 @@ Partial Public Class MainForm
     aboutDialog.ShowDialog(Me)
   End Sub
 
-  Private Sub OnProxySettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub OnProxySettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProxySettingsToolStripMenuItem.Click
     Dim proxyDialog As New ProxySettingsDialog
     ' If there is no saved proxy file, or it loads as Nothing, the dialog opens with its defaults.
     If System.IO.File.Exists(AppPaths.SettingsFolder() & ResourceStrings.ProxySettingsFileName()) Then

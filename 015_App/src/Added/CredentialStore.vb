@@ -19,6 +19,20 @@ Namespace ConfigHelpers
             Return Pelvera.DMS.ProfileManagerBase.GetNetworkCredential(profileName)
         End Function
 
+        ''' <summary>The network credential of the named stored profile.</summary>
+        Public Shared Function GetCredentialProfile(ByVal profileName As String) As NetworkCredential
+            Return TryCast(Pelvera.DMS.ProfileManagerBase.GetNetworkCredential(profileName), NetworkCredential)
+        End Function
+
+        ''' <summary>The names of the stored profiles, sorted unless asked as listed.</summary>
+        Public Shared Function GetProfileNames(ByVal sortAsListed As Boolean) As String()
+            Return Pelvera.DMS.ProfileManagerBase.GetProfiles(sortAsListed)
+        End Function
+
+        Public Shared Function GetStoredProfileNames(ByVal sortAsListed As Boolean) As String()
+            Return GetProfileNames(sortAsListed)
+        End Function
+
     End Class
 
 End Namespace
