@@ -1,7 +1,7 @@
-' The list exporter's settings folder and settings-file store (ConfigHelpers.AppDataPaths,
-' ConfigHelpers.SettingsFileStore), written from their callers (the proxy settings form): the folder
-' is the program's settings folder under the common application data; the store hands on to the
-' task model's XML store.
+' The list exporter's folders, settings-file store and product details (ConfigHelpers.AppDataPaths,
+' ConfigHelpers.SettingsFileStore, ConfigHelpers.ApplicationInfo), written from their callers (the
+' proxy settings and export options forms): the settings folder is under the common application data;
+' the store hands on to the task model's XML store; the product details to the product information.
 Imports System.IO
 
 Namespace ConfigHelpers
@@ -16,6 +16,11 @@ Namespace ConfigHelpers
             Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), Pelvera.Windows.Application.Usage.Product.ShortName & "", "Settings") & Path.DirectorySeparatorChar
         End Function
 
+        ''' <summary>The folder that an export goes to unless the user picks another: the user's documents.</summary>
+        Public Shared Function GetDefaultExportFolder() As String
+            Return Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+        End Function
+
     End Class
 
     Public NotInheritable Class SettingsFileStore(Of T As Class)
@@ -27,6 +32,25 @@ Namespace ConfigHelpers
         Public Shared Sub Serialize(ByVal settings As T, ByVal filePath As String)
             ExportHostModel.ServiceLocator(Of T).Serialize(settings, filePath)
         End Sub
+
+    End Class
+
+End Namespace
+
+Namespace ConfigHelpers
+
+    ''' <summary>The program's product details as the list exporter's forms read them (from the product information).</summary>
+    Public NotInheritable Class ApplicationInfo
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>The caption of the program's message boxes: the application's name.</summary>
+        Public Shared ReadOnly Property ProductTitle As String
+            Get
+                Return Pelvera.Windows.Application.Usage.Product.ApplicationName
+            End Get
+        End Property
 
     End Class
 

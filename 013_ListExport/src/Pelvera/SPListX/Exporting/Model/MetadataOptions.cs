@@ -220,7 +220,9 @@ namespace Pelvera.SPListX.Exporting.Model
 
             DefaultColumnsExceptPermission = 4,
             // 015's wizard page resets the columns to this default (the field's initial value).
-            ListFormsOnly = ExportAllUserDefined
+            ListFormsOnly = ExportAllUserDefined,
+            // 015's column renaming: the renamed columns are picked from the selected ones.
+            WithNewColumnNames = ExportSelected
 
         }
 
@@ -256,7 +258,10 @@ namespace Pelvera.SPListX.Exporting.Model
 
             Excel = XLSX,
 
-            Xml = XML
+            Xml = XML,
+
+            // 015's metadata page reads this other version's Excel XML kind (shown as the XML option).
+            Excel_XML = 7
 
         }
 
@@ -289,6 +294,16 @@ namespace Pelvera.SPListX.Exporting.Model
             Default = UseFileNameMaskWithView,
 
             NameOnly = UseFileNameMask,
+            // 015's metadata page: Other is a mask of the user's own, None no selection; the page's
+            // presets of the other version that have no convention here keep values of their own.
+            Other = UseFileNameMask,
+            None = 0,
+            ListName = Libraryname,
+            ListName_Timestamp = Libraryname_Timestamp,
+            DocumentName = 9,
+            SiteName = 10,
+            ListName_DateTime = 11,
+            Metadata = 12,
 
         }
 

@@ -1,7 +1,7 @@
 Imports Pelvera.Windows.Application.Logging
 
 Namespace Pelvera.Windows.Application.UI
-Public NotInheritable Class MacroBuilderDialog
+Partial Public NotInheritable Class MacroBuilderDialog
     Inherits System.Windows.Forms.Form
 
     ''' <summary>

@@ -8,6 +8,8 @@ Namespace Pelvera.Windows.Application.UI
         AngleParenthesis
         SquareBrackets
         FlowerBraces
+        ' The other versions' names of the braces style (015's wizard pages, 039's item options).
+        DoubleBrace = FlowerBraces
     End Enum
 
     Public Enum ProcessStartThreadUsage
