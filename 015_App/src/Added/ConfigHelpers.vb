@@ -1,6 +1,6 @@
 ' The list exporter's folders, settings-file store and product details (ConfigHelpers.AppDataPaths,
-' ConfigHelpers.SettingsFileStore, ConfigHelpers.ApplicationInfo), written from their callers (the
-' proxy settings and export options forms): the settings folder is under the common application data;
+' ConfigHelpers.SettingsFileStore/SettingsSerializer, ConfigHelpers.ApplicationInfo), written from their
+' callers (the proxy settings, export options and favorites forms): the settings folder is under the common application data;
 ' the store hands on to the task model's XML store; the product details to the product information.
 Imports System.IO
 
@@ -14,6 +14,11 @@ Namespace ConfigHelpers
         ''' <summary>The program's settings folder, with a trailing separator (callers append the file name).</summary>
         Public Shared Function ConfigurationFolder() As String
             Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), Pelvera.Windows.Application.Usage.Product.ShortName & "", "Settings") & Path.DirectorySeparatorChar
+        End Function
+
+        ''' <summary>The user's own storage folder of the program (favorites), with a trailing separator.</summary>
+        Public Shared Function GetLocalStoragePath() As String
+            Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), Pelvera.Windows.Application.Usage.Product.ShortName & "") & Path.DirectorySeparatorChar
         End Function
 
         ''' <summary>The folder that an export goes to unless the user picks another: the user's documents.</summary>
@@ -32,6 +37,23 @@ Namespace ConfigHelpers
         Public Shared Sub Serialize(ByVal settings As T, ByVal filePath As String)
             ExportHostModel.ServiceLocator(Of T).Serialize(settings, filePath)
         End Sub
+
+    End Class
+
+    Public NotInheritable Class SettingsSerializer(Of T As Class)
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>Writes the settings as XML to the file.</summary>
+        Public Shared Sub Save(ByVal settings As T, ByVal filePath As String)
+            ExportHostModel.ServiceLocator(Of T).Serialize(settings, filePath)
+        End Sub
+
+        ''' <summary>Reads the settings from the XML file (Nothing when it is missing or unreadable).</summary>
+        Public Shared Function Load(ByVal filePath As String) As T
+            Return ExportHostModel.ServiceLocator(Of T).Deserialize(filePath)
+        End Function
 
     End Class
 

@@ -1,14 +1,21 @@
 ' The status reporter that the list exporter's dialogs start their work through, written from its
-' callers (ProfileManagerForm): AskForStatus shows the status dialog and raises UpdateStatusOrRefresh
-' with the key on the dialog's worker; UpdateSubStatus reports a text and a percentage. It is the
-' usynL status dialog controller under the names these dialogs call.
+' callers (ProfileManagerForm, CredentialManagerForm, AdCredentialForm, FavoritesForm): it shows the status dialog
+' and raises the keyed work on the dialog's worker, then reports a text and a percentage. It is the
+' usynL status dialog controller under the names these dialogs call; the dialogs of the other versions
+' name the same members differently (AskForStatus/UpdateProcessStatus/QueueTask,
+' UpdateStatusOrRefresh/StatusChanged/ThreadedTaskStarted, UpdateStatus/SetProcessTime/SetIsPrimaryMessage,
+' UpdateSubStatus/UpdateProcessStatus/SetStatus), so each name is here.
 Imports Pelvera.Windows.Application.UI
+
+Namespace usynL
 
 ''' <summary>Runs a keyed piece of work behind the status dialog and reports its progress.</summary>
 Public Class ProcessStatusReporter
-    Inherits usynL.StatusDialogController
+    Inherits StatusDialogController
 
     Public Event UpdateStatusOrRefresh(ByVal sender As Object, ByVal e As ActionEventArgs)
+    Public Event StatusChanged(ByVal sender As Object, ByVal e As ActionEventArgs)
+    Public Event ThreadedTaskStarted(ByVal sender As Object, ByVal e As ActionEventArgs)
 
     Public Sub New(ByVal supportsCancel As Boolean)
         MyBase.New(supportsCancel)
@@ -19,8 +26,24 @@ Public Class ProcessStatusReporter
         Run(owner, key, argument)
     End Sub
 
+    Public Sub UpdateProcessStatus(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+        Run(owner, key, argument)
+    End Sub
+
+    Public Sub QueueTask(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+        Run(owner, key, argument)
+    End Sub
+
     ''' <summary>Shows or hides the dialog's progress bar.</summary>
     Public Sub UpdateStatus(ByVal showProgress As Boolean)
+        ProgressVisible = showProgress
+    End Sub
+
+    Public Sub SetProcessTime(ByVal showProgress As Boolean)
+        ProgressVisible = showProgress
+    End Sub
+
+    Public Sub SetIsPrimaryMessage(ByVal showProgress As Boolean)
         ProgressVisible = showProgress
     End Sub
 
@@ -28,19 +51,30 @@ Public Class ProcessStatusReporter
         MyBase.UpdateStatus(statusText, percentage)
     End Sub
 
+    Public Sub UpdateProcessStatus(ByVal statusText As String, ByVal percentage As Integer)
+        MyBase.UpdateStatus(statusText, percentage)
+    End Sub
+
+    Public Sub SetStatus(ByVal statusText As String, ByVal percentage As Integer)
+        MyBase.UpdateStatus(statusText, percentage)
+    End Sub
+
     Private Sub OnProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
-        RaiseEvent UpdateStatusOrRefresh(sender, New ActionEventArgs(e.Key, e.Argument))
+        Dim args As New ActionEventArgs(e.Key)
+        RaiseEvent UpdateStatusOrRefresh(sender, args)
+        RaiseEvent StatusChanged(sender, args)
+        RaiseEvent ThreadedTaskStarted(sender, args)
     End Sub
 
 End Class
 
-''' <summary>The key and argument of the work that the status dialog runs.</summary>
+''' <summary>The key of the work that the status dialog runs.</summary>
 Public Class ActionEventArgs
     Inherits EventArgs
 
     Private ReadOnly statusKey As String
 
-    Public Sub New(ByVal key As String, ByVal argument As Object)
+    Public Sub New(ByVal key As String)
         statusKey = key
     End Sub
 
@@ -48,4 +82,10 @@ Public Class ActionEventArgs
         Return statusKey
     End Function
 
+    Public Function GetMessage() As String
+        Return statusKey
+    End Function
+
 End Class
+
+End Namespace

@@ -83,12 +83,18 @@ namespace Pelvera.SPListX.Exporting.Model
         {
             AllContentInIndex = 0,
             CurrentSiteAndSubSite,
-            CurrentList
+            CurrentList,
+            // 015's search options form names these two scopes so.
+            FullIndex = AllContentInIndex,
+            CurrentSiteCollection = CurrentSiteAndSubSite
         }
         public enum SearchEnumerationLevel
         {
             All = 0,
-            ItemsOnly       
+            ItemsOnly,
+            // 015's search options form names these so.
+            ALLResults = All,
+            Items = ItemsOnly
         }
         public enum SearchResultType
         {
