@@ -16,6 +16,16 @@ Namespace ConfigHelpers
             Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), Pelvera.Windows.Application.Usage.Product.ShortName & "", "Settings") & Path.DirectorySeparatorChar
         End Function
 
+        ''' <summary>The program's settings folder, with a trailing separator.</summary>
+        Public Shared Function GetSettingsFolder() As String
+            Return ConfigurationFolder()
+        End Function
+
+        ''' <summary>The program's settings folder, without a trailing separator (callers append one and the file name).</summary>
+        Public Shared Function GetAppDataPath() As String
+            Return ConfigurationFolder().TrimEnd(Path.DirectorySeparatorChar)
+        End Function
+
         ''' <summary>The user's own storage folder of the program (favorites), with a trailing separator.</summary>
         Public Shared Function GetLocalStoragePath() As String
             Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), Pelvera.Windows.Application.Usage.Product.ShortName & "") & Path.DirectorySeparatorChar
@@ -37,6 +47,19 @@ Namespace ConfigHelpers
         Public Shared Sub Serialize(ByVal settings As T, ByVal filePath As String)
             ExportHostModel.ServiceLocator(Of T).Serialize(settings, filePath)
         End Sub
+
+        Public Shared Sub Save(ByVal settings As T, ByVal filePath As String)
+            Serialize(settings, filePath)
+        End Sub
+
+        ''' <summary>Reads the settings from the XML file (Nothing when it is missing or unreadable).</summary>
+        Public Shared Function Deserialize(ByVal filePath As String) As T
+            Return ExportHostModel.ServiceLocator(Of T).Deserialize(filePath)
+        End Function
+
+        Public Shared Function Load(ByVal filePath As String) As T
+            Return Deserialize(filePath)
+        End Function
 
     End Class
 

@@ -33,6 +33,20 @@ Namespace ConfigHelpers
             Return GetProfileNames(sortAsListed)
         End Function
 
+        Public Shared Function GetAllCredentials(ByVal sortAsListed As Boolean) As String()
+            Return GetProfileNames(sortAsListed)
+        End Function
+
+        ''' <summary>The stored credential of the named profile.</summary>
+        Public Shared Function Load(ByVal profileName As String) As NetworkCredential
+            Return GetCredentialProfile(profileName)
+        End Function
+
+        ''' <summary>Stores a profile of the name with the password.</summary>
+        Public Shared Function SaveCredential(ByVal profileName As String, ByVal password As String) As Boolean
+            Return Pelvera.DMS.ProfileManagerBase.AddProfile(profileName, password)
+        End Function
+
     End Class
 
 End Namespace
