@@ -3026,5 +3026,14 @@ Partial Friend NotInheritable Class StringTable
     Friend Shared Function euh() As String
         Return NameOf(euh)
     End Function
+    Friend Shared Function Ш() As String
+        Return NameOf(Ш)
+    End Function
+    Friend Shared Function ΐ() As String
+        Return NameOf(ΐ)
+    End Function
+    Friend Shared Function ι() As String
+        Return NameOf(ι)
+    End Function
 End Class
 End Namespace
