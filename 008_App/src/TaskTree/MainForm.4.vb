@@ -387,7 +387,7 @@ Namespace TaskTree
             End Try
         End Sub
 
-        Private Sub ShowTaskEditDialog(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub ShowTaskEditDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles NewTaskMenuItem.Click, EditTaskMenuItem.Click, NewTaskButton.Click, EditTaskButton.Click
             Dim construct = New TaskEditDialog
             Dim result = construct.ShowDialog(Me)
             If result = System.Windows.Forms.DialogResult.OK Then
