@@ -1,4 +1,7 @@
-// Members of the task model that 015's list-exporter forms call under other names.
+// Members of the task model that 015's list-exporter forms call under other names or that they
+// call and the model does not hold: the task copier's load, rename and file copy.
+using System.IO;
+
 namespace Pelvera.SPListX
 {
     public partial class TaskBase
@@ -7,5 +10,33 @@ namespace Pelvera.SPListX
         /// The task's name under the name 015's condition form calls (empty for a task not saved yet).
         /// </summary>
         public string PF7lmZ() { return GetTaskName(); }
+    }
+}
+
+namespace Pelvera.SPListX.Exporting.Model
+{
+    public partial class TaskSettings
+    {
+        /// <summary>The saved task of the name (null when it can't be read).</summary>
+        public static TaskSettings CreateInstance(string taskName, string taskType)
+        {
+            return Load(taskName, taskName);
+        }
+
+        /// <summary>Makes these settings the settings of a new task of the name, in that task's own folder.</summary>
+        public void CopyTask(string destinationTaskName)
+        {
+            TaskName = destinationTaskName ?? string.Empty;
+            SetTaskLocation(string.Empty);
+        }
+
+        /// <summary>Copies the source task's items file into this task's folder.</summary>
+        public void CopyTaskFiles(string sourceTaskName)
+        {
+            string sourceItems = Path.Combine(Path.GetDirectoryName(BuildSettingsPath(sourceTaskName)), Path.GetFileName(GetItemsFilePath()));
+            if (!File.Exists(sourceItems)) return;
+            Directory.CreateDirectory(Path.GetDirectoryName(GetItemsFilePath()));
+            File.Copy(sourceItems, GetItemsFilePath(), true);
+        }
     }
 }
