@@ -20,7 +20,7 @@ namespace Pelvera.SPListX.Exporting.Model
     /// </summary>
     [XmlTypeAttribute("MetadataOptions", Namespace = "http://schemas.pelvera.com/SPListX/metadatasettings/")]
 
-    public class MetadataOptions
+    public partial class MetadataOptions
 
     {
 
