@@ -11,16 +11,14 @@ Namespace WwqmCZ
 
         ''' <summary>
         ''' Whether the share can be reached; else False with the reason in errorMessage. The profile's
-        ''' password is used by the system's own sign-in to the share.
+        ''' password is used by the system's own sign-in to the share. The last argument's use is not known
+        ''' (its one caller passes False).
         ''' </summary>
-        Public Shared Function ValidateLocation(ByVal location As String, ByVal profileName As String, ByVal password As String, ByRef errorMessage As String, ByVal createFolder As Boolean) As Boolean
+        Public Shared Function ValidateLocation(ByVal location As String, ByVal profileName As String, ByVal password As String, ByRef errorMessage As String, ByVal validationOption As Boolean) As Boolean
             Try
                 If Not Directory.Exists(location) Then
-                    If Not createFolder Then
-                        errorMessage = String.Format("The location {0} can't be reached.", location)
-                        Return False
-                    End If
-                    Directory.CreateDirectory(location)
+                    errorMessage = String.Format("The location {0} can't be reached.", location)
+                    Return False
                 End If
                 Directory.GetFileSystemEntries(location)
                 Return True
