@@ -63,13 +63,13 @@ Partial Public Class ImportResultsForm
         End Set
     End Property
 
-    Private _PagewiseReader As App2.IPagedDataSource
-    Public Property PagewiseReader() As App2.IPagedDataSource
+    Private _PagewiseReader As Pelvera.Dockit.Importing.Model.IReadPage
+    Public Property PagewiseReader() As Pelvera.Dockit.Importing.Model.IReadPage
         Get
             Return _PagewiseReader
         End Get
 
-        Set(ByVal value As App2.IPagedDataSource)
+        Set(ByVal value As Pelvera.Dockit.Importing.Model.IReadPage)
             _PagewiseReader = value
         End Set
     End Property

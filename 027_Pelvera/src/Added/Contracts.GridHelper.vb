@@ -1,0 +1,55 @@
+Imports DocumentTools
+
+Namespace Contracts
+
+    ''' <summary>
+    ''' The other version's grid helper (ActivityDialogs' results and category forms, App/Scheduling panels): 020's
+    ''' DocumentTools.DataGridHelper under the names those forms call. The pairs show in the callers: the painting lock
+    ''' taken with a handle ends with IntPtr.Zero; the Fill sizing that locks the grid ends with the sizing that
+    ''' unlocks it.
+    ''' </summary>
+    Public NotInheritable Class GridHelper
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>Locks painting of a window; IntPtr.Zero ends the lock.</summary>
+        Public Shared Sub bFim7Z(ByVal handle As IntPtr)
+            DataGridHelper.LockWindowUpdate(handle)
+        End Sub
+
+        ''' <summary>Locks the grid and sizes its columns to fill it (ended by PFlbh).</summary>
+        Public Shared Sub Sz1ySZ(ByVal grid As DataGridView)
+            DataGridHelper.FitColumns(grid)
+        End Sub
+
+        ''' <summary>Keeps the filled widths, widens narrow columns and unlocks painting.</summary>
+        Public Shared Sub PFlbh(ByVal grid As DataGridView)
+            DataGridHelper.AutoSizeColumns(grid)
+        End Sub
+
+        ''' <summary>Clears the rows on the grid's own thread.</summary>
+        Public Shared Sub KSrfOZ(ByVal grid As DataGridView)
+            DataGridHelper.ClearRows(grid)
+        End Sub
+
+        ''' <summary>Widens every column to the minimum when the first one is narrower.</summary>
+        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As DataGridView)
+            DataGridHelper.EnsureMinimumColumnWidth(grid)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' The OLE DB connection string of an activity-log file, as the results form calls it: 010's
+    ''' Contracts.ConnectionStringHelper (the table name to read comes back in the second argument).
+    ''' </summary>
+    Public NotInheritable Class ConnectionStringBuilder
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Function PNbtMZ(ByVal filePath As String, ByRef tableName As String) As String
+            Return ConnectionStringHelper.Build(filePath, tableName)
+        End Function
+    End Class
+End Namespace
