@@ -25,8 +25,9 @@ Namespace Pelvera.Windows.Application.UI
         WindowsAPICodePack
         ' 022's data viewer dialog names the thread pool (ReuseExistingThreadAlways) a thread queue.
         usethreadqueue = ReuseExistingThreadAlways
-        ' 027's ActivityLogDialog names this one for its load and save.
+        ' 027's ActivityLogDialog names this one for its load and save, its SelectFailedItemsDialog the next.
         UIThread
+        FilteringOfImportTasks
     End Enum
 
 End Namespace
