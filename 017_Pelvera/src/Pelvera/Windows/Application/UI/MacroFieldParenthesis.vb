@@ -28,6 +28,8 @@ Namespace Pelvera.Windows.Application.UI
         ' 027's ActivityLogDialog names this one for its load and save, its SelectFailedItemsDialog the next.
         UIThread
         FilteringOfImportTasks
+        ' 027's AccountPickerForm reads a domain's accounts on a thread of its own.
+        AllThreads
     End Enum
 
 End Namespace
