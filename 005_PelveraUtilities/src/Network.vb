@@ -59,6 +59,8 @@ Public Class Network
         SHARES_HIDDEN = 2
         SHARES_SPECIAL = 4
         SHARES_VISIBLE = 1
+        ' 027's share selection dialog names the visible disk shares so.
+        ShareDisk = SHARES_VISIBLE
         SHARES_VISIBLE_HIDDEN = 5
         SHARES_VISIBLE_HIDDEN_ADMIN = 6
         SHARES_VISIBLE_HIDDEN_ADMIN_SPECIAL = 7

@@ -30,6 +30,11 @@ Namespace LoggerProvider
         Private Sub New()
         End Sub
 
+        ''' <summary>The program's error log.</summary>
+        Public Shared Function eWkNW() As Pelvera.Windows.Application.Logging.IErrorLogWriter
+            Return Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter
+        End Function
+
         ''' <summary>The writer of the SharePoint requests' errors: the program's error log.</summary>
         Public Shared Function GetSPLogger() As Pelvera.Windows.Application.Logging.IErrorLogWriter
             Return Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter
@@ -39,8 +44,39 @@ End Namespace
 
 Namespace ApplicationHost
 
-    ''' <summary>Reads the access rules of shares, folders and SharePoint objects for the permission forms; the
-    ''' account picker creates one before it reads a domain's accounts.</summary>
+    ''' <summary>Reads the access rules of shares and folders for the permission forms: 020's
+    ''' DocumentTools.FileRightsReader under the other version's names.</summary>
     Partial Public Class AclReader
+        Inherits DocumentTools.FileRightsReader
+
+        ''' <summary>The server of a UNC path (this machine for a local path).</summary>
+        Public Function __n5e33e90739f22b671128e395(ByVal path As String) As String
+            Return GetServerName(path)
+        End Function
+
+        ''' <summary>True when the path is shared on the server; the share's status text comes back in output.</summary>
+        Public Function __nb0ef3b94f829c555e5a62b5f(ByVal path As String, ByVal share As String, ByVal credential As NetworkCredential, ByRef output As String) As Boolean
+            Return IsShared(path, share, credential, output)
+        End Function
+
+        ''' <summary>The access rules of a file or folder, explicit and inherited, by SID.</summary>
+        Public Function __nc1c4b7f7b342dc42cb45d03a(ByVal path As String) As System.Security.AccessControl.AuthorizationRuleCollection
+            Return GetAccessRuleCollection(path)
+        End Function
+
+        ''' <summary>The account name of a SID on a machine.</summary>
+        Public Function __nb3c103adbcd9c3d157c6ac0f(ByVal machineName As String, ByVal sid As System.Security.Principal.SecurityIdentifier) As String
+            Return GetAccountName(machineName, sid)
+        End Function
+
+        ''' <summary>The users and groups of a share with their permission.</summary>
+        Public Function iXkUN(ByVal folder As String, ByVal share As String, ByVal credential As NetworkCredential, ByRef output As String) As Dictionary(Of String, String)
+            Return GetSharePermissions(folder, share, credential, output)
+        End Function
+
+        ''' <summary>The effective rights of an identity (its SID string, as the access rules name it) on a path.</summary>
+        Public Function eUQiOZ(ByVal path As String, ByVal domain As String, ByVal identity As String) As System.Security.AccessControl.FileSystemRights
+            Return GetEffectiveRights(identity, path, True)
+        End Function
     End Class
 End Namespace

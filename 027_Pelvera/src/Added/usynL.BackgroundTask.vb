@@ -13,6 +13,7 @@ Namespace usynL
 
         ''' <summary>The named process starts: each form handles it under its own name for it.</summary>
         Public Event UpdateStatus(ByVal sender As Object, ByVal e As ProgressEventArgs)
+        Public Event BackgroundTaskCompleted(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
         Public Sub New(Optional ByVal supportsCancel As Boolean = False)
             MyBase.New(supportsCancel)
@@ -25,6 +26,7 @@ Namespace usynL
         Private Sub OnProcessStart(ByVal sender As Object, ByVal e As ProcessStartEventArgs) Handles MyBase.ProcessStart
             Dim args As New ProgressEventArgs(e.ProcessName, e.ProcessStartInfo)
             RaiseEvent UpdateStatus(sender, args)
+            RaiseEvent BackgroundTaskCompleted(sender, args)
         End Sub
 
         ''' <summary>Shows the progress window and runs the named process.</summary>
@@ -41,6 +43,36 @@ Namespace usynL
         Public Sub IsStartConversion(ByVal started As Boolean)
             MarqueeStyle = started
         End Sub
+
+        ''' <summary>Shows a status line in the progress window.</summary>
+        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String)
+            OnProcessStatusUpdate(statusText)
+        End Sub
+
+        ''' <summary>Shows a status line and the percentage done.</summary>
+        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String, ByVal percentageCompleted As Integer)
+            OnProcessStatusUpdate(statusText, percentageCompleted)
+        End Sub
+
+        ''' <summary>Shows or hides the progress bar (shown while a counted loop reports its percentage).</summary>
+        Public Sub __nf0af8cc65dc0498c2851cd99(ByVal show As Boolean)
+            ShowProgressBar = show
+        End Sub
+
+        ''' <summary>Shows the progress window and runs the named process.</summary>
+        Public Sub __n8ac99317c1eaf9a81127e756(ByVal parent As Object, ByVal processName As String, ByVal processStartInfo As Object)
+            StartProcess(parent, processName, processStartInfo)
+        End Sub
+
+        ''' <summary>A running bar (True) while a step of unknown length goes on; False before a counted loop.</summary>
+        Public Sub __n31a2719482419b0b956ec4ca(ByVal running As Boolean)
+            MarqueeStyle = running
+        End Sub
+
+        ''' <summary>True once the user has asked the progress window to cancel.</summary>
+        Public Function __n63503696df3665f66c9c53e2() As Boolean
+            Return IsCancelRequested
+        End Function
     End Class
 
     ''' <summary>The name and payload of a process started on a BackgroundTask.</summary>
@@ -50,6 +82,18 @@ Namespace usynL
         Public Sub New(ByVal processName As String, ByVal processStartInfo As Object)
             MyBase.New(processName, processStartInfo)
         End Sub
+
+        ''' <summary>The name of the process that starts.</summary>
+        Public ReadOnly Property jpY74() As String
+            Get
+                Return ProcessName
+            End Get
+        End Property
+
+        ''' <summary>What the process was started with.</summary>
+        Public Function nDYHUZ() As Object
+            Return ProcessStartInfo
+        End Function
 
         ''' <summary>The name of the process that starts.</summary>
         Public ReadOnly Property StatusMessage() As String

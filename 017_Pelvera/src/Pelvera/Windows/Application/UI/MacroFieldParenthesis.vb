@@ -30,6 +30,8 @@ Namespace Pelvera.Windows.Application.UI
         FilteringOfImportTasks
         ' 027's AccountPickerForm reads a domain's accounts on a thread of its own.
         AllThreads
+        ' 027's ShareSelectionForm scans the shares on one.
+        SingleThreadUsage
     End Enum
 
 End Namespace

@@ -1,0 +1,16 @@
+Namespace jDxyR
+
+    ''' <summary>
+    ''' A value in single quotes, inner quotes doubled, for DataTable filters and status texts: 017's
+    ''' Pelvera.Windows.Application.Text.StringFormat.Quotes under the other version's names. Partial, so the other
+    ''' folders' callers add the names they use beside.
+    ''' </summary>
+    Partial Public NotInheritable Class FilterQuoter
+        Private Sub New()
+        End Sub
+
+        Public Shared Function __n96f397fa6b31703baea07a75(ByVal value As Object) As String
+            Return Pelvera.Windows.Application.Text.StringFormat.Quotes(value)
+        End Function
+    End Class
+End Namespace
