@@ -6,9 +6,9 @@ Namespace usynL
     ''' The other version's progress-window runner (Dialogs' account, connection, share and permission forms): 017's
     ''' ProcessStatusUpdater under the names these forms call. The forms start a named process on it with the
     ''' progress window shown; the process runs in the handler of its start event, reports its status and asks for
-    ''' a cancel through it.
+    ''' a cancel through it. Partial: the other folders' forms name more of its members and events.
     ''' </summary>
-    Public Class BackgroundTask
+    Partial Public Class BackgroundTask
         Inherits ProcessStatusUpdater
 
         ''' <summary>The named process starts: each form handles it under its own name for it.</summary>
@@ -76,7 +76,7 @@ Namespace usynL
     End Class
 
     ''' <summary>The name and payload of a process started on a BackgroundTask.</summary>
-    Public Class ProgressEventArgs
+    Partial Public Class ProgressEventArgs
         Inherits ProcessStartEventArgs
 
         Public Sub New(ByVal processName As String, ByVal processStartInfo As Object)
