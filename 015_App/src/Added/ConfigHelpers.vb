@@ -1,7 +1,8 @@
-' The list exporter's folders, settings-file store and product details (ConfigHelpers.AppDataPaths,
-' ConfigHelpers.SettingsFileStore/SettingsSerializer, ConfigHelpers.ApplicationInfo), written from their
-' callers (the proxy settings, export options and favorites forms): the settings folder is under the common application data;
-' the store hands on to the task model's XML store; the product details to the product information.
+' The list exporter's folders and settings stores (ConfigHelpers.AppDataPaths, StoreSettings,
+' SettingsFileStore, SettingsSerializer), written from their callers (the proxy settings, export options,
+' favorites and credential forms, the settings migrator): the settings folder is under the common
+' application data, the data folder is the store settings' user data path; the stores hand on to the
+' task model's XML store.
 Imports System.IO
 
 Namespace ConfigHelpers
@@ -14,6 +15,36 @@ Namespace ConfigHelpers
         ''' <summary>The program's settings folder, with a trailing separator (callers append the file name).</summary>
         Public Shared Function ConfigurationFolder() As String
             Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), Pelvera.Windows.Application.Usage.Product.ShortName & "", "Settings") & Path.DirectorySeparatorChar
+        End Function
+
+        Private Shared dataFolderPath As String
+
+        ''' <summary>Reads the data folder again from the store settings (after they changed).</summary>
+        Public Shared Sub Reload()
+            dataFolderPath = StoreSettings.Current.CommonUserDataPath
+            If String.IsNullOrEmpty(dataFolderPath) Then
+                dataFolderPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), Pelvera.Windows.Application.Usage.Product.ShortName & "", "Data")
+            End If
+        End Sub
+
+        ''' <summary>The program's data folder (the store settings' user data path), with a trailing separator.</summary>
+        Public Shared Function GetDataFolder() As String
+            If dataFolderPath Is Nothing Then Reload()
+            Return dataFolderPath.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
+        End Function
+
+        ''' <summary>The folder of the licence files, in the data folder.</summary>
+        Public Shared Function GetLicenseFolder() As String
+            Return GetDataFolder() & "License" & Path.DirectorySeparatorChar
+        End Function
+
+        ''' <summary>The folder of the error log, in the data folder.</summary>
+        Public Shared Function GetErrorLogFolder() As String
+            Return GetDataFolder() & "Logs" & Path.DirectorySeparatorChar
+        End Function
+
+        Public Shared Function GetComputerName() As String
+            Return Environment.MachineName
         End Function
 
         ''' <summary>The program's settings folder, with a trailing separator.</summary>
@@ -80,22 +111,27 @@ Namespace ConfigHelpers
 
     End Class
 
-End Namespace
+    ''' <summary>Where the program keeps its users' data; the settings migrator points it at a new folder.</summary>
+    Public Class StoreSettings
 
-Namespace ConfigHelpers
+        Private Shared ReadOnly currentSettings As New StoreSettings()
 
-    ''' <summary>The program's product details as the list exporter's forms read them (from the product information).</summary>
-    Public NotInheritable Class ApplicationInfo
-
-        Private Sub New()
-        End Sub
-
-        ''' <summary>The caption of the program's message boxes: the application's name.</summary>
-        Public Shared ReadOnly Property ProductTitle As String
+        Public Shared ReadOnly Property Current As StoreSettings
             Get
-                Return Pelvera.Windows.Application.Usage.Product.ApplicationName
+                Return currentSettings
             End Get
         End Property
+
+        ''' <summary>The users' data folder (empty: the program's default).</summary>
+        Public Property CommonUserDataPath As String = String.Empty
+
+        ''' <summary>Points the error log at the log folder of the users' data folder.</summary>
+        Public Shared Sub SetLogOptions()
+            Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter
+            If writer IsNot Nothing AndAlso Not String.IsNullOrEmpty(Current.CommonUserDataPath) Then
+                writer.ErrorLogPath = Path.Combine(Current.CommonUserDataPath, "Logs")
+            End If
+        End Sub
 
     End Class
 

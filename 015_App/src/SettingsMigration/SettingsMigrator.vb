@@ -334,7 +334,7 @@ Public Class SettingsMigrator
         Dim gourceProcess() As Process = Nothing
         Try
 
-            gourceProcess = Diagnostics.Process.GetProcessesByName(StringTable.ClientProcessName())
+            gourceProcess = System.Diagnostics.Process.GetProcessesByName(StringTable.ClientProcessName())
 
             If Not gourceProcess Is Nothing AndAlso gourceProcess.Length > 0 Then
                 isLstxClientRunning = True
@@ -343,7 +343,7 @@ Public Class SettingsMigrator
             End If
 
             gourceProcess = Nothing
-            gourceProcess = Diagnostics.Process.GetProcessesByName(StringTable.AlternateClientProcessName())
+            gourceProcess = System.Diagnostics.Process.GetProcessesByName(StringTable.AlternateClientProcessName())
 
             If Not gourceProcess Is Nothing AndAlso gourceProcess.Length > 0 Then
                 isLstxClientRunning = True
