@@ -17,6 +17,19 @@ Namespace Pelvera.Windows.Application.UI
         ReuseExistingThreadAlways
         ' 022's DataFileViewerDialog names this one: like every value but ReuseExistingThreadAlways, a new thread.
         Asynchronous
+        ' The names that 039's dialogs use: UseExisting is ReuseExistingThreadAlways, the others a new thread.
+        UseExisting = ReuseExistingThreadAlways
+        BackgroundThread
+        ExternalThreadRequired
+        MainThread
+        Separate
+        Custom
+        WindowsAPICodePack
+        ' 022's data viewer dialog names the thread pool (ReuseExistingThreadAlways) a thread queue.
+        usethreadqueue = ReuseExistingThreadAlways
+        ' 027's ActivityLogDialog names this one for its load and save, its SelectFailedItemsDialog the next.
+        UIThread
+        FilteringOfImportTasks
     End Enum
 
 End Namespace
