@@ -7,11 +7,6 @@ Namespace ConfigHelpers
 
     Partial Class AppDataPaths
 
-        ''' <summary>The program's data folder (categories), with a trailing separator (callers append the file name).</summary>
-        Public Shared Function GetDataFolder() As String
-            Return ConfigurationFolder()
-        End Function
-
         ''' <summary>The user's own data folder of the program (file shares), without a trailing separator.</summary>
         Public Shared Function GetAppDataFolder() As String
             Return GetLocalStoragePath().TrimEnd(Path.DirectorySeparatorChar)
