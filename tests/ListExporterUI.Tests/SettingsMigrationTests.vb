@@ -59,6 +59,8 @@ Public Class SettingsMigrationTests
         Finally
             ConfigHelpers.StoreSettings.Current.CommonUserDataPath = previousPath
             ConfigHelpers.AppDataPaths.Reload()
+            ' The migration points the error log at the new folder's log folder; it goes away here.
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ErrorLogPath = Path.GetTempPath()
             Directory.Delete(root, True)
         End Try
     End Sub
