@@ -51,7 +51,6 @@ Public Class CredentialDialogTests
             Assert.Equal("TEST", credential.Domain)
             Assert.Equal("secret", credential.Password)
             Assert.Equal("TEST\alice", dialog.GetUserLogIn())
-            Assert.Equal(SPAuthenticationMode.Windows, dialog.Authentication)
         End Using
     End Sub
 

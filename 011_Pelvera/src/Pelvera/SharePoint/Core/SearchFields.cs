@@ -356,7 +356,7 @@ namespace Pelvera.SharePoint.Core
     /// <summary>
     /// Not marked for XML; used in memory to build rules before they become Rules and SubRules.
     /// </summary>
-    public class RuleInfo
+    public partial class RuleInfo
     {
         public string DisplayRule;
         public string InternalRule;
@@ -391,7 +391,7 @@ namespace Pelvera.SharePoint.Core
 
     }
 
-    public class SubRuleInfo
+    public partial class SubRuleInfo
     {
         public string DisplayName;
         public string InternalName;
