@@ -7,6 +7,7 @@ Imports Pelvera.Windows.Application.Text
 Imports System.IO
 Imports System.Web.Services
 Imports Pelvera.SharePoint.Remoting.ObjectModel
+Imports Pelvera.DMS
 
 
 

@@ -165,8 +165,6 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         RO_UNKNOWN
         Lists_SPListItemEntries
         OneNote_OneNotePageDocumentEntries
-        SharePointList
-        ListObject
         Empty
         Webs
         RemoteObject
@@ -184,6 +182,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ' The kinds 013's list exporter tells a url apart by: a folder of a web, a document of a library.
         WebFolder
         DocumentLibraryItem
+        ' The list updater UI's names of a list (other versions').
+        SharePointList = List
+        ListObject = List
     End Enum
 
     Public Enum RequestType

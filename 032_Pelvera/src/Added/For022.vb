@@ -1,0 +1,166 @@
+' The list updater UI (part 022) reads the remote model under its other versions' names (a list's fields
+' as FieldInfoCollection, a field's editability as FieldEditable, ...): the same meanings of 032's model,
+' under those names.
+Imports System.Net
+Imports System.Windows.Forms
+Imports Pelvera.Windows.Application.UI
+
+Namespace Pelvera.SharePoint.Remoting.RequestManagement
+
+    Partial Public Class HttpRequestManager
+
+        Private _localTempStoragePath As String = String.Empty
+
+        ''' <summary>The updater dialogs' four-argument form: no parent window for the sign-in prompts.</summary>
+        Public Sub New(ByVal credentials As ICredentials, ByVal requestParity As String, ByVal authenticationMode As SPAuthenticationMode, ByVal provider As StsProvider)
+            Me.New(credentials, requestParity, authenticationMode, provider, Nothing)
+        End Sub
+
+        ''' <summary>The library-list dialog's form: its last argument is whether the client object model is used.</summary>
+        Public Sub New(ByVal credentials As ICredentials, ByVal requestParity As String, ByVal authenticationMode As SPAuthenticationMode, ByVal provider As StsProvider, ByVal parentWindow As Form, ByVal useCsomApi As Boolean)
+            Me.New(credentials, requestParity, authenticationMode, provider, parentWindow)
+            Me.UseCsomApi = useCsomApi
+        End Sub
+
+        ''' <summary>The folder where the dialogs let the connection keep its downloads.</summary>
+        Public Property LocalTempStoragePath As String
+            Get
+                Return _localTempStoragePath
+            End Get
+            Set(value As String)
+                _localTempStoragePath = If(value, String.Empty)
+            End Set
+        End Property
+
+        Public Sub SetCustomProxyTempFolder(ByVal folderPath As String)
+            LocalTempStoragePath = folderPath
+        End Sub
+
+        ''' <summary>
+        ''' The web at url (Connect); a failure comes back in errorMessage, with Nothing. The dialogs call
+        ''' it as GetOfficialWebWithFileSize, GetSharePointWeb and GetWeb.
+        ''' </summary>
+        Public Function GetWeb(ByVal url As String, ByRef errorMessage As String, ByVal updater As ProcessStatusUpdater) As SPWeb
+            Try
+                errorMessage = String.Empty
+                Return Connect(url, String.Empty, updater)
+            Catch ex As Exception
+                errorMessage = ex.Message
+                Return Nothing
+            End Try
+        End Function
+
+        Public Function GetSharePointWeb(ByVal url As String, ByRef errorMessage As String, ByVal updater As ProcessStatusUpdater) As SPWeb
+            Return GetWeb(url, errorMessage, updater)
+        End Function
+
+        Public Function GetOfficialWebWithFileSize(ByVal url As String, ByRef errorMessage As String) As SPWeb
+            Return GetWeb(url, errorMessage, Nothing)
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting
+
+    Partial Public Class SPList
+
+        ''' <summary>The list's fields, under the updater dialogs' names.</summary>
+        Public ReadOnly Property FieldInfoCollection As SPFieldCollection
+            Get
+                Return Fields
+            End Get
+        End Property
+
+        Public Function GetSharePointListFields() As SPFieldCollection
+            Return Fields
+        End Function
+
+        ''' <summary>The list's full URL, by which the dialogs open it again.</summary>
+        Public ReadOnly Property ListSPUrl As String
+            Get
+                Return AbsoluteUrl
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' 1 when the list holds files (a document library: its items have a file name and a checked-out
+        ''' state), else 0.
+        ''' </summary>
+        Public ReadOnly Property XplicaFieldExists As Integer
+            Get
+                Return If(BaseType = 1, 1, 0)
+            End Get
+        End Property
+
+    End Class
+
+    Partial Public Class SPField
+
+        ''' <summary>A field whose value an update may set.</summary>
+        Public ReadOnly Property FieldEditable As Boolean
+            Get
+                Return IsUpdatable
+            End Get
+        End Property
+
+        Public ReadOnly Property IsPropertyChangeable As Boolean
+            Get
+                Return IsUpdatable
+            End Get
+        End Property
+
+        ''' <summary>The field's SharePoint type name (Text, DateTime, Choice, ...).</summary>
+        Public ReadOnly Property TypeAsString As String
+            Get
+                Return Type
+            End Get
+        End Property
+
+        Public ReadOnly Property FieldTypeAsString As String
+            Get
+                Return Type
+            End Get
+        End Property
+
+        Public ReadOnly Property SchemaFieldType As String
+            Get
+                Return Type
+            End Get
+        End Property
+
+        Public ReadOnly Property Name As String
+            Get
+                Return InternalName
+            End Get
+        End Property
+
+        Public ReadOnly Property [ReadOnly] As Boolean
+            Get
+                Return ReadOnlyField
+            End Get
+        End Property
+
+        Public ReadOnly Property IsRichText As Boolean
+            Get
+                Return RichText
+            End Get
+        End Property
+
+    End Class
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting
+
+    Partial Public Class SPWeb
+
+        ''' <summary>The web's URL, which the library-list dialog shows once it is connected.</summary>
+        Public Function GetSharePointListUrl() As String
+            Return Url
+        End Function
+
+    End Class
+
+End Namespace
