@@ -164,3 +164,74 @@ Namespace Pelvera.SharePoint.Remoting
     End Class
 
 End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.UI
+
+    Partial Public Class SPTreeNode
+
+        ''' <summary>The node's kind, as the item-selection dialog reads it.</summary>
+        Public ReadOnly Property SharePointTreeNodeType As SPTreeNodeType
+            Get
+                Return Type
+            End Get
+        End Property
+
+        ''' <summary>The node's URL, as the item-selection dialog adds it to the task's items.</summary>
+        Public ReadOnly Property SharePointItemUrl As String
+            Get
+                Return Url
+            End Get
+        End Property
+
+    End Class
+
+End Namespace
+
+Namespace Pelvera.Dockit.UIManagement
+
+    ''' <summary>A folder or file node of the site tree, as the item-selection dialog names it.</summary>
+    Public Class SharePointFileFolderTreeNode
+        Inherits Pelvera.SharePoint.Remoting.UI.SPTreeNode
+
+        Friend Sub New(ByVal treeNodeType As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType, ByVal nodeText As String, ByVal nodeUrl As String)
+            MyBase.New(treeNodeType, nodeText, nodeUrl)
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting
+
+    Partial Public Class SPWeb
+
+        ''' <summary>The web's lists, as the item-selection dialog reads them.</summary>
+        Public Function GetSharePointLists() As SPListCollection
+            Return Lists
+        End Function
+
+        ''' <summary>The folder, file or list at url (GetRemoteObject), as the item-selection dialog reads it.</summary>
+        Public Function GetObjectFromUrl(ByVal url As String, ByRef type As RequestManagement.RemoteObjectType) As Object
+            Return GetRemoteObject(url, type)
+        End Function
+
+    End Class
+
+    Partial Public Class SPList
+
+        ''' <summary>The list's template (SharePoint's BaseTemplate), under the item-selection dialog's name.</summary>
+        Public ReadOnly Property BaseTemplate As Integer
+            Get
+                Return ServerTemplate
+            End Get
+        End Property
+
+        Public ReadOnly Property Hidden As Boolean
+            Get
+                Return IsHidden
+            End Get
+        End Property
+
+    End Class
+
+End Namespace
