@@ -57,7 +57,7 @@ Public Class SaveAsNewTemplete
 
 
     Dim mappTemplate As List(Of String)
-    Dim _columnMappingtemplateManager As Controls.MappingSettings
+    Dim _columnMappingtemplateManager As Pelvera.DMS.Controls.MappingSettings
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Dim Proceed As Boolean = False
         Dim newTemplateName As String = cboDestination.Text.Trim
