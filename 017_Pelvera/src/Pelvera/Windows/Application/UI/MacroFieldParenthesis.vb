@@ -8,6 +8,8 @@ Namespace Pelvera.Windows.Application.UI
         AngleParenthesis
         SquareBrackets
         FlowerBraces
+        ' The other versions' names of the braces style (015's wizard pages, 039's item options).
+        DoubleBrace = FlowerBraces
     End Enum
 
     Public Enum ProcessStartThreadUsage
@@ -25,6 +27,13 @@ Namespace Pelvera.Windows.Application.UI
         WindowsAPICodePack
         ' 022's data viewer dialog names the thread pool (ReuseExistingThreadAlways) a thread queue.
         usethreadqueue = ReuseExistingThreadAlways
+        ' 027's ActivityLogDialog names this one for its load and save, its SelectFailedItemsDialog the next.
+        UIThread
+        FilteringOfImportTasks
+        ' 027's AccountPickerForm reads a domain's accounts on a thread of its own.
+        AllThreads
+        ' 027's ShareSelectionForm scans the shares on one.
+        SingleThreadUsage
     End Enum
 
 End Namespace
