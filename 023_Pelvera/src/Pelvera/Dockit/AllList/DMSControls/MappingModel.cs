@@ -117,12 +117,6 @@ namespace Pelvera.DMS.Controls
             Pelvera.Windows.Application.Data.XmlSerializationManager<MappingSettings>.Serialize(this, MappingSettingsFile);
         }
 
-        /// <summary>Whether a template of that name is saved (the file CreateInstance loads).</summary>
-        public static bool IsTemplateExists(string templateName, bool isO365Template)
-        {
-            return !string.IsNullOrEmpty(templateName) && System.IO.File.Exists(GetTemplateFile(templateName));
-        }
-
         /// <summary>The mapping type as the task stores it: the column's own type text.</summary>
         public static string GetCustomMappingValue(string type)
         {
