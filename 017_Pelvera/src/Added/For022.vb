@@ -28,3 +28,25 @@ Namespace Pelvera.Windows.Application.UI
     End Class
 
 End Namespace
+
+Namespace usynL
+
+    Partial Public Class WizardPageBase
+
+        ''' <summary>
+        ''' The page's banner description (FormView.Description) under the name that the list updater's
+        ''' schedule pages set.
+        ''' </summary>
+        <System.ComponentModel.Browsable(False)>
+        Public Property HeaderDescription() As String
+            Get
+                Return Description
+            End Get
+            Set(ByVal value As String)
+                Description = value
+            End Set
+        End Property
+
+    End Class
+
+End Namespace

@@ -14,6 +14,14 @@ namespace Pelvera.DocKIT.AllList
             set { ActionType = value; }
         }
 
+        /// <summary>The action type under the name that the schedule wizard's description page reads.</summary>
+        [XmlIgnore]
+        public BaseActionType TaskAction
+        {
+            get { return ActionType; }
+            set { ActionType = value; }
+        }
+
         /// <summary>The settings file of a task that was saved before; empty for a new task.</summary>
         [XmlIgnore]
         public string ConfigurationFile

@@ -1,0 +1,22 @@
+Imports Pelvera.Windows.Application.Logging
+
+Namespace Logging
+
+    ''' <summary>
+    ''' The application's error log writer (ErrorLog.ActiveErrorLogWriter, as 017's AppLogger gives it) under the
+    ''' name that the list updater's other-version wizards write to.
+    ''' </summary>
+    Public NotInheritable Class LogHost
+
+        Private Sub New()
+        End Sub
+
+        Public Shared ReadOnly Property Logger() As IErrorLogWriter
+            Get
+                Return ErrorLog.ActiveErrorLogWriter
+            End Get
+        End Property
+
+    End Class
+
+End Namespace
