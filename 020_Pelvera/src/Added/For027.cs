@@ -14,6 +14,17 @@ namespace Pelvera.DocKIT.Controls
         {
             return TemplateExists(templateName);
         }
+
+        // The names 027's destination-name dialog gives LoadTemplate and TemplateExists.
+        public static MappingSettings GetDefaultFile(string templateName)
+        {
+            return LoadTemplate(templateName);
+        }
+
+        public static bool Exists(string templateName)
+        {
+            return TemplateExists(templateName);
+        }
     }
 
     public partial class PermissionsMappingSettings

@@ -42,6 +42,10 @@ Namespace Pelvera.SharePoint.Remoting
         ' The names that 022's fill-in settings dialog uses for the first two choices.
         AddNewValuesRegardless = AlwaysAddNewValues
         AddNewValuesOnlyFillInChoiceEnabled = UseSharePointDefault
+        ' The names that 027's fill-in settings dialog uses for its three choices.
+        None = DoNotAddNewValues
+        AlwaysAppend = AlwaysAddNewValues
+        AppendIfEnabled = UseSharePointDefault
     End Enum
 #End Region
 
