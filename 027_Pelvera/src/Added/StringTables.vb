@@ -149,3 +149,28 @@ Namespace My.Resources
         End Function
     End Class
 End Namespace
+
+Namespace My.Resources
+    ''' <summary>String resources of the wizard pages (Wizard/Pages), not in the resource file; each returns its own name.</summary>
+    Friend Module WizardPageResources
+        Friend ReadOnly Property ОбСтраницаПодключения() As String
+            Get
+                Return NameOf(ОбСтраницаПодключения)
+            End Get
+        End Property
+    End Module
+End Namespace
+
+Namespace Localization
+    ''' <summary>The task-type names the wizard pages compare with (FileVersionStatus); each returns its own name.</summary>
+    Public NotInheritable Class Resources
+        Private Sub New()
+        End Sub
+
+        Public Shared ReadOnly Property Windows_Task() As String
+            Get
+                Return NameOf(Windows_Task)
+            End Get
+        End Property
+    End Class
+End Namespace

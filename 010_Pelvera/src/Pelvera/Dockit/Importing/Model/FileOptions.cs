@@ -32,7 +32,9 @@ namespace Pelvera.Dockit.Importing.Model
             /// <summary>
             /// Creates a new file after setting the source file attributes
             /// </summary>
-            CreateNewFile
+            CreateNewFile,
+            /// <summary>027's wizard pages' name of Overwrite.</summary>
+            OverwriteFile = Overwrite
         };
         /// <summary>
         /// Defines the options available when the latest version is under editing
@@ -50,7 +52,9 @@ namespace Pelvera.Dockit.Importing.Model
             /// <summary>
             /// Checkin the existing changes
             /// </summary>
-            CheckIn
+            CheckIn,
+            /// <summary>027's wizard pages' name of CheckIn (shown and saved as the check-in option).</summary>
+            Unspecified = CheckIn
         };
         /// <summary>
         /// Defines the documnet status after importing the source.

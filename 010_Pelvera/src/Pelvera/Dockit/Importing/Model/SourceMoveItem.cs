@@ -22,7 +22,9 @@ namespace Pelvera.Dockit.Importing.Model
             Move,
             Delete,
             ExcludeErrorsAndWarning,
-            IncludeWarningsOnly
+            IncludeWarningsOnly,
+            // 027's post-migration page's name of the first move option (its default).
+            MoveAfterImport = MoveAllFiles
         }
 
         private const string TableName = "SourceMoveItem";
