@@ -40,3 +40,15 @@ namespace Pelvera.DocKIT.Controls
         }
     }
 }
+
+namespace Pelvera.DocKIT.Controls
+{
+    // The two settings 027's ImportConditionDialog gives its field list (designer and code): the name of the bound
+    // items' member that holds each item's group, and the item shown highlighted.
+    public partial class GroupingCombobox
+    {
+        public string GroupMember { get; set; }
+
+        public int HighlightIndex { get; set; }
+    }
+}

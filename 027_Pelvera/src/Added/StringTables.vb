@@ -174,3 +174,33 @@ Namespace Localization
         End Property
     End Class
 End Namespace
+
+Namespace My.Resources
+    ''' <summary>String resources of the wizard's rules page (RulesPage), not in the resource file; each returns its own name.</summary>
+    Friend NotInheritable Class Wizard
+        Private Sub New()
+        End Sub
+
+        Friend Shared ReadOnly Property RulesError() As String
+            Get
+                Return NameOf(RulesError)
+            End Get
+        End Property
+    End Class
+
+    Friend NotInheritable Class [Global]
+        Private Sub New()
+        End Sub
+
+        Friend NotInheritable Class Commons
+            Private Sub New()
+            End Sub
+
+            Friend Shared ReadOnly Property CommonError() As String
+                Get
+                    Return NameOf(CommonError)
+                End Get
+            End Property
+        End Class
+    End Class
+End Namespace

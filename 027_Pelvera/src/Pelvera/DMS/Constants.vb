@@ -12,6 +12,9 @@ Namespace Pelvera.DMS
         ' config folder under a data root (TaskManager.ConfigFolderPath), holding the mapping templates
         Public Const TEMPLATES As String = "\Config"
         Public Const COL_FOLDERSELECTION As String = "COL_FOLDERSELECTION"
+        ' the task type and the rule group name that ImportConditionDialog compares with
+        Public Const NODEFILTERTASK As String = "NODEFILTERTASK"
+        Public Const FILEPROPERTIESGROUP As String = "FILEPROPERTIESGROUP"
         Public Const COL_IMPORT_FILTER As String = "COL_IMPORT_FILTER"
         Public Const COL_IMPORT_ONLY As String = "COL_IMPORT_ONLY"
         Public Const COL_MAPPINGCOLUMN_NOT_MAPPED As String = "COL_MAPPINGCOLUMN_NOT_MAPPED"

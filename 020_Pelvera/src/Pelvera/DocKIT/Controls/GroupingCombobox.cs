@@ -7,7 +7,7 @@ using System.Linq;
 
 namespace Pelvera.DocKIT.Controls
 {
-    public class GroupingCombobox : ComboBox
+    public partial class GroupingCombobox : ComboBox
     {
         private System.ComponentModel.IContainer components = null;
 

@@ -39,7 +39,7 @@ Public Class ImportConditionDialog
     Private _metadataRuleSettings As MetadataRuleSettings
     Private _folderMetadataRuleSettings As FolderMetadataRuleSettings
 
-    Public Sub New(ByVal settings As Model.TaskSettings, ByVal rules As ListBox.ObjectCollection, ByVal isFolderRule As Boolean)
+    Public Sub New(ByVal settings As Pelvera.Dockit.Importing.Model.TaskSettings, ByVal rules As ListBox.ObjectCollection, ByVal isFolderRule As Boolean)
 
         'This call is required by the designer.
         InitializeComponent()

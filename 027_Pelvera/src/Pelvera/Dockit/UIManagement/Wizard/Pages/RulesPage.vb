@@ -66,22 +66,22 @@ Partial Public Class RulesPage : Implements Pelvera.Windows.Application.UI.IWiza
 #Region " Methods "
 
     Protected Sub SetError(ByVal control As System.Windows.Forms.Control, ByVal Message As String)
-        Pelvera.Windows.Application.UI.FormViewError.SetIconAlignment(control, ErrorIconAlignment.MiddleRight)
-        Pelvera.Windows.Application.UI.FormViewError.SetError(control, Message)
+        FormViewError.SetIconAlignment(control, ErrorIconAlignment.MiddleRight)
+        FormViewError.SetError(control, Message)
         ' Throws if the control is not on a form, because FindForm returns Nothing.
         MessageBox.Show(Message, control.FindForm.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Sub
 
     Protected Sub ClearError(ByVal control As System.Windows.Forms.Control)
-        Pelvera.Windows.Application.UI.FormViewError.SetError(control, String.Empty)
+        FormViewError.SetError(control, String.Empty)
     End Sub
 
     Protected Function GetError(ByVal control As System.Windows.Forms.Control) As String
-        Return Pelvera.Windows.Application.UI.FormViewError.GetError(control)
+        Return FormViewError.GetError(control)
     End Function
 
     Protected Sub ClearAllErrors()
-        Pelvera.Windows.Application.UI.FormViewError.Clear()
+        FormViewError.Clear()
     End Sub
 
     Public Overrides Sub Load()
