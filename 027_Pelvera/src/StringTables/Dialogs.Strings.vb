@@ -1,5 +1,5 @@
-' String table of 027's import-condition dialog (Pelvera/Dockit/UIManagement/Dialogs/ImportConditionDialog): the first
-' commit leaves it out. Per BUILD.md each member returns its own name (placeholder).
+' String table of 027's import-condition dialog (Pelvera/Dockit/UIManagement/Dialogs/ImportConditionDialog) and the wizard's
+' FileOptionsPage (which imports the Dialogs namespace): the first commit leaves it out. Per BUILD.md each member returns its own name (placeholder).
 Namespace Pelvera.Dockit.UIManagement.Dialogs
     Friend NotInheritable Class Strings
         Private Sub New()
@@ -344,6 +344,18 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
         End Function
         Public Shared Function [WADCARDCHARACTER](ParamArray args As Object()) As String
             Return NameOf([WADCARDCHARACTER])
+        End Function
+        Public Shared Function [Taskbase](ParamArray args As Object()) As String
+            Return NameOf([Taskbase])
+        End Function
+        Public Shared Function [SpecifyAtLeastOneUniqueTokenNameForPrependOrAppend](ParamArray args As Object()) As String
+            Return NameOf([SpecifyAtLeastOneUniqueTokenNameForPrependOrAppend])
+        End Function
+        Public Shared Function [SpecifyValidFileNameForPrependOrAppend](ParamArray args As Object()) As String
+            Return NameOf([SpecifyValidFileNameForPrependOrAppend])
+        End Function
+        Public Shared Function [DisallowedCharacters](ParamArray args As Object()) As String
+            Return NameOf([DisallowedCharacters])
         End Function
     End Class
 End Namespace

@@ -33,8 +33,11 @@ namespace Pelvera.Dockit.Importing.Model
             /// Creates a new file after setting the source file attributes
             /// </summary>
             CreateNewFile,
-            /// <summary>027's wizard pages' name of Overwrite.</summary>
-            OverwriteFile = Overwrite
+            /// <summary>027's wizard pages' names of Overwrite, DontOverwrite, CreateNewFile and CreateNewVersion.</summary>
+            OverwriteFile = Overwrite,
+            DoNotImport = DontOverwrite,
+            Rename = CreateNewFile,
+            Newversion = CreateNewVersion
         };
         /// <summary>
         /// Defines the options available when the latest version is under editing
@@ -53,8 +56,10 @@ namespace Pelvera.Dockit.Importing.Model
             /// Checkin the existing changes
             /// </summary>
             CheckIn,
-            /// <summary>027's wizard pages' name of CheckIn (shown and saved as the check-in option).</summary>
-            Unspecified = CheckIn
+            /// <summary>027's wizard pages' names of CheckIn (shown and saved as the check-in option) and Overwrite.</summary>
+            Unspecified = CheckIn,
+            CheckInAfterMigration = CheckIn,
+            OverwriteCheckOut = Overwrite
         };
         /// <summary>
         /// Defines the documnet status after importing the source.

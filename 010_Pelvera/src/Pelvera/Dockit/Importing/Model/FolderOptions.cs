@@ -27,7 +27,10 @@ namespace Pelvera.Dockit.Importing.Model
             Overwrite,
             /// <summary>Create a new folder with a different name.
             /// </summary>
-            CreateNewFolder
+            CreateNewFolder,
+            /// <summary>027's file-options page's names of DontOverwrite and CreateNewFolder.</summary>
+            DoNotMigrate = DontOverwrite,
+            Rename = CreateNewFolder
         }
 
         internal FolderOptions()
