@@ -25,6 +25,12 @@ namespace Pelvera.DocKIT.Controls
         {
             return TemplateExists(templateName);
         }
+
+        // The name 027's DestinationNameForm gives LoadTemplate.
+        public static MappingSettings Create(string templateName)
+        {
+            return LoadTemplate(templateName);
+        }
     }
 
     public partial class PermissionsMappingSettings
@@ -35,6 +41,17 @@ namespace Pelvera.DocKIT.Controls
         }
 
         public static bool IsTemplateExists(string templateName, bool userMapping, bool domainMapping, bool isO365Template)
+        {
+            return TemplateExists(templateName, userMapping, domainMapping);
+        }
+
+        // The names 027's DestinationNameForm gives Load and TemplateExists.
+        public static PermissionsMappingSettings Create(string templateName, bool userMapping, bool domainMapping)
+        {
+            return Load(templateName, userMapping, domainMapping);
+        }
+
+        public static bool Exists(string templateName, bool userMapping, bool domainMapping)
         {
             return TemplateExists(templateName, userMapping, domainMapping);
         }

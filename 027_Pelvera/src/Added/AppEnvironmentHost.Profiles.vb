@@ -33,6 +33,16 @@ Namespace AppEnvironmentHost
             Return IsProfileExists(profileName)
         End Function
 
+        ''' <summary>The names of the stored profiles (SharePointConnectDialog's list).</summary>
+        Public Shared Function GetProfileNames(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
+        ''' <summary>The network credential of a stored profile (SharePointConnectDialog).</summary>
+        Public Shared Function GetProfileCredentials(ByVal profileName As String) As ICredentials
+            Return GetNetworkCredential(profileName)
+        End Function
+
     End Class
 
     Partial Public NotInheritable Class CredentialLookup

@@ -30,6 +30,8 @@ Namespace Pelvera.Windows.Application.UI
         ' 027's ActivityLogDialog names this one for its load and save, its SelectFailedItemsDialog the next.
         UIThread
         FilteringOfImportTasks
+        ' 027's UserImportForm names this one (a new thread).
+        NewThread
     End Enum
 
 End Namespace
