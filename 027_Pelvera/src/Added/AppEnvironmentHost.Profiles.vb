@@ -43,12 +43,22 @@ Namespace AppEnvironmentHost
             Return GetNetworkCredential(profileName)
         End Function
 
+        ''' <summary>True when a profile of that name is stored (LoginForm).</summary>
+        Public Shared Function DoesProfileExist(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
     End Class
 
     Partial Public NotInheritable Class CredentialLookup
         ''' <summary>Splits a profile's user name into account and domain (DOMAIN\account).</summary>
         Public Shared Function J9x9u(ByVal profileName As String, ByRef accountName As String, ByRef domain As String) As Boolean
             Return Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(profileName, accountName, domain)
+        End Function
+
+        ''' <summary>LoginForm's name of the same split (J9x9u).</summary>
+        Public Shared Function GetUserNameAndDomain(ByVal profileName As String, ByRef accountName As String, ByRef domain As String) As Boolean
+            Return J9x9u(profileName, accountName, domain)
         End Function
     End Class
 

@@ -204,3 +204,102 @@ Namespace My.Resources
         End Class
     End Class
 End Namespace
+
+Namespace My.Resources
+    ''' <summary>String resources of the login dialog (SharePointConnection/LoginForm), not in the resource file; each returns its
+    ''' own name. (017's My.Resources.Resource is Friend to 017.)</summary>
+    Friend NotInheritable Class Resource
+        Private Sub New()
+        End Sub
+
+        Friend Shared ReadOnly Property BackSlash() As String
+            Get
+                Return NameOf(BackSlash)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property YourDescription() As String
+            Get
+                Return NameOf(YourDescription)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property YourSecret() As String
+            Get
+                Return NameOf(YourSecret)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ErrManadatoryField() As String
+            Get
+                Return NameOf(ErrManadatoryField)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ForwardSlash() As String
+            Get
+                Return NameOf(ForwardSlash)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CredentialsText() As String
+            Get
+                Return NameOf(CredentialsText)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property UserNameFormat() As String
+            Get
+                Return NameOf(UserNameFormat)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ChangeCredentialsTitle() As String
+            Get
+                Return NameOf(ChangeCredentialsTitle)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ChangeCredentialsText() As String
+            Get
+                Return NameOf(ChangeCredentialsText)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ErrorSettingCombobox() As String
+            Get
+                Return NameOf(ErrorSettingCombobox)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ErrorSettingComboboxDESCRIPTION() As String
+            Get
+                Return NameOf(ErrorSettingComboboxDESCRIPTION)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ErrorCouldNotGetCredentials() As String
+            Get
+                Return NameOf(ErrorCouldNotGetCredentials)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CurrentUser() As String
+            Get
+                Return NameOf(CurrentUser)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ExplicitCredentials() As String
+            Get
+                Return NameOf(ExplicitCredentials)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ProfileCredentials() As String
+            Get
+                Return NameOf(ProfileCredentials)
+            End Get
+        End Property
+    End Class
+End Namespace
