@@ -69,3 +69,54 @@ namespace Pelvera.DocKIT.Controls
         public int HighlightIndex { get; set; }
     }
 }
+
+namespace Pelvera.DocKIT
+{
+    // The metadata file that 027's dialogs read through the fetcher (BrowseFavouriteColumnsDialog, ShowMetadataForm):
+    // the file and sheet they set, read a page at a time through the same OLE DB connection GetSheetNames uses.
+    public static partial class FileInfoFetcher
+    {
+        private static System.Data.DataTable _extractedMetadataTable = new System.Data.DataTable();
+
+        public static string MetadataFile { get; set; }
+
+        public static string MetaddataSheetName { get; set; }
+
+        /// <summary>The rows of the metadata file, set by IsValidMetadataTable.</summary>
+        public static long TotalReordCount { get; private set; }
+
+        /// <summary>The page last read by ReadMetadataFileAsPage (or IsValidMetadataTable).</summary>
+        public static System.Data.DataTable ExtractedMetadataTable()
+        {
+            return _extractedMetadataTable;
+        }
+
+        /// <summary>Reads count rows of the metadata file from startIndex (0 is the first row after the header).</summary>
+        public static void ReadMetadataFileAsPage(int startIndex, int count)
+        {
+            System.Data.DataTable table = new System.Data.DataTable();
+            string sheetName = MetaddataSheetName ?? string.Empty;
+            using (System.Data.OleDb.OleDbConnection connection = new System.Data.OleDb.OleDbConnection(GenerateConnectionString(MetadataFile, ref sheetName)))
+            using (System.Data.OleDb.OleDbDataAdapter adapter = new System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [" + sheetName + "]", connection))
+            {
+                adapter.Fill(startIndex, count, table);
+            }
+            _extractedMetadataTable = table;
+        }
+
+        /// <summary>True when the metadata file reads as a table with columns; counts its rows.</summary>
+        public static bool IsValidMetadataTable()
+        {
+            System.Data.DataTable table = new System.Data.DataTable();
+            string sheetName = MetaddataSheetName ?? string.Empty;
+            using (System.Data.OleDb.OleDbConnection connection = new System.Data.OleDb.OleDbConnection(GenerateConnectionString(MetadataFile, ref sheetName)))
+            using (System.Data.OleDb.OleDbDataAdapter adapter = new System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [" + sheetName + "]", connection))
+            {
+                adapter.Fill(table);
+            }
+            _extractedMetadataTable = table;
+            TotalReordCount = table.Rows.Count;
+            return table.Columns.Count > 0;
+        }
+    }
+}

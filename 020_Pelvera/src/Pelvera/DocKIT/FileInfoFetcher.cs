@@ -14,7 +14,7 @@ namespace Pelvera.DocKIT
     /// Static helpers for reading spreadsheet and text files through OLE DB, and for checking which
     /// application Windows has registered to open a file.
     /// </summary>
-    public static class FileInfoFetcher
+    public static partial class FileInfoFetcher
     {
         /// <summary>
         /// Returns the worksheet names in the workbook with the trailing '$' removed. Errors from

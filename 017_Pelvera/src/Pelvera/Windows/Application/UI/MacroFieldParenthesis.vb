@@ -30,8 +30,9 @@ Namespace Pelvera.Windows.Application.UI
         ' 027's ActivityLogDialog names this one for its load and save, its SelectFailedItemsDialog the next.
         UIThread
         FilteringOfImportTasks
-        ' 027's UserImportForm names this one (a new thread).
+        ' 027's UserImportForm and ShowMetadataForm name these (a new thread).
         NewThread
+        Inline
     End Enum
 
 End Namespace

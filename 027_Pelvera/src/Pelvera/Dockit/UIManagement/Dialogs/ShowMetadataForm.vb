@@ -422,21 +422,21 @@ Public Class ShowMetadataForm
             contentSize = 0
             Select Case folderTraversal
                 Case LoadSpecialConstants.FolderTraversalNone
-                    files = IO.File.GetFiles(sourcePath, IO.SearchOption.AllDirectories, contentSize).Count
-                    folders = IO.Directory.GetFolders(sourcePath, IO.SearchOption.AllDirectories).Count
+                    files = IO.File.GetFiles(sourcePath, System.IO.SearchOption.AllDirectories, contentSize).Count
+                    folders = IO.Directory.GetFolders(sourcePath, System.IO.SearchOption.AllDirectories).Count
                 Case LoadSpecialConstants.FolderNone
                     contentSize = IO.File.GetFileLength(sourcePath)
                     files = 1
                     folders = 0
                 Case LoadSpecialConstants.FolderFilesOnly
-                    files = IO.File.GetFiles(sourcePath, IO.SearchOption.AllDirectories, contentSize).Count
+                    files = IO.File.GetFiles(sourcePath, System.IO.SearchOption.AllDirectories, contentSize).Count
                     folders = 0
                 Case LoadSpecialConstants.FolderAndSubFolders
                     contentSize = 0
                     files = 0
-                    folders = IO.Directory.GetFolders(sourcePath, IO.SearchOption.AllDirectories).Count
+                    folders = IO.Directory.GetFolders(sourcePath, System.IO.SearchOption.AllDirectories).Count
                 Case LoadSpecialConstants.SubFoldersOnly
-                    files = IO.File.GetFiles(sourcePath, IO.SearchOption.TopDirectoryOnly, contentSize).Count
+                    files = IO.File.GetFiles(sourcePath, System.IO.SearchOption.TopDirectoryOnly, contentSize).Count
                     folders = 0
                 Case Else
                     files = 0
