@@ -33,6 +33,10 @@ Namespace Pelvera.Windows.Application.UI
         ' 027's UserImportForm and ShowMetadataForm name these (a new thread).
         NewThread
         Inline
+        ' 027's AccountPickerForm reads a domain's accounts on a thread of its own.
+        AllThreads
+        ' 027's ShareSelectionForm scans the shares on one.
+        SingleThreadUsage
     End Enum
 
 End Namespace
