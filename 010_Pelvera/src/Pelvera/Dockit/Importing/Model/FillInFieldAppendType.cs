@@ -4,6 +4,8 @@ namespace Pelvera.Dockit.Importing.Model
 	{
 		DoNotAddNewValues,
 		AlwaysAddNewValues,
-		UseSharePointDefault
+		UseSharePointDefault,
+		// 027's mapping-load page resets it to [Nothing], the enum's zero (Visual Basic's Nothing for an enum).
+		Nothing = DoNotAddNewValues
 	}
 }

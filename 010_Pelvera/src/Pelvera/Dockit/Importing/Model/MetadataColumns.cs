@@ -9,7 +9,7 @@ namespace Pelvera.Dockit.Importing.Model
     /// Represents the metadata columns selected for importing metadata from a metadata file.
     /// </summary>
     ///<seealso cref="XPlicaExecutor.ImportMetadata"/>    
-    public class MetadataColumns
+    public partial class MetadataColumns
     {        
         /// <summary>
         /// Each selected column is one row of this table, and the rows stay in the order they were
