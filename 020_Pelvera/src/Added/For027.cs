@@ -120,3 +120,15 @@ namespace Pelvera.DocKIT
         }
     }
 }
+
+namespace DocumentTools
+{
+    // 027's ReimportFilterPage reads the navigator's wizard session as Wizard (ApplicationPath); it is set as Options.
+    public abstract partial class WizardNavigator
+    {
+        public ITaskWizard Wizard
+        {
+            get { return Options; }
+        }
+    }
+}

@@ -68,7 +68,7 @@ namespace DocumentTools {
   /// Hosts wizard pages one at a time in a filling panel and moves between them; subclasses add
   /// pages in Initialize.
   /// </summary>
-  public abstract class WizardNavigator : IDisposable {
+  public abstract partial class WizardNavigator : IDisposable {
     private Panel hostPanel;
     private List<WizardPage> pages;
     private ITaskWizard options;

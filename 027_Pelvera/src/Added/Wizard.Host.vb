@@ -1,14 +1,11 @@
 ' Written from its callers (the pages of Pelvera/Dockit/UIManagement/Wizard/Pages); the first commit holds none of these types.
 ' - WizardContainer: the form that hosts a navigator's pages (they read WizardContainer.GetWizardObjectIsNewValue(ParentForm)
 '   and ParentForm.WizardBaseObject.ISNewTask). Laid out and wired like the migrator's host (039 LibraryTaskWizard).
-' - IWizardManager: the wizard's session object (WizardBaseObject) as the pages read it.
+' The wizard's session object (WizardBaseObject: TaskName, ApplicationPath, TaskType, ISNewTask, ShowWizard) is 020's
+' DocumentTools.ITaskWizard, the contract the other task wizards' sessions have too.
 Imports Pelvera.Windows.Application.UI
 
 Namespace Pelvera.Dockit.UIManagement.Wizard
-    Public Interface IWizardManager
-        Property ISNewTask As Boolean
-    End Interface
-
     Public Class WizardContainer
         Inherits System.Windows.Forms.Form
 
@@ -48,7 +45,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard
         End Sub
 
         ''' <summary>The wizard's session; the pages read ISNewTask from it.</summary>
-        Public Property WizardBaseObject As IWizardManager
+        Public Property WizardBaseObject As Global.DocumentTools.ITaskWizard
 
         ''' <summary>The panel a navigator shows its pages in (NavigatorBase's containerPanel).</summary>
         Public ReadOnly Property ContainerPanel As Panel

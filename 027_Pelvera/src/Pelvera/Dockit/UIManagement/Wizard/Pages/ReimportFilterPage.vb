@@ -218,7 +218,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
             ' The dialog opens at the current target path. The text changes only when the user
             ' confirms with OK.
             Me.MoveFolderBrowserDialog.SelectedPath = Me.txtTargetLocation.Text
-            If Me.MoveFolderBrowserDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If Me.MoveFolderBrowserDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Me.txtTargetLocation.Text = Me.MoveFolderBrowserDialog.SelectedPath
             End If
             Me.IsDirty = True
