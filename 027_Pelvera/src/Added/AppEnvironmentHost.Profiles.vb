@@ -33,12 +33,32 @@ Namespace AppEnvironmentHost
             Return IsProfileExists(profileName)
         End Function
 
+        ''' <summary>The names of the stored profiles (SharePointConnectDialog's list).</summary>
+        Public Shared Function GetProfileNames(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
+        ''' <summary>The network credential of a stored profile (SharePointConnectDialog).</summary>
+        Public Shared Function GetProfileCredentials(ByVal profileName As String) As ICredentials
+            Return GetNetworkCredential(profileName)
+        End Function
+
+        ''' <summary>True when a profile of that name is stored (LoginForm).</summary>
+        Public Shared Function DoesProfileExist(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
     End Class
 
     Partial Public NotInheritable Class CredentialLookup
         ''' <summary>Splits a profile's user name into account and domain (DOMAIN\account).</summary>
         Public Shared Function J9x9u(ByVal profileName As String, ByRef accountName As String, ByRef domain As String) As Boolean
             Return Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(profileName, accountName, domain)
+        End Function
+
+        ''' <summary>LoginForm's name of the same split (J9x9u).</summary>
+        Public Shared Function GetUserNameAndDomain(ByVal profileName As String, ByRef accountName As String, ByRef domain As String) As Boolean
+            Return J9x9u(profileName, accountName, domain)
         End Function
     End Class
 

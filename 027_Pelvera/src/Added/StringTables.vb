@@ -149,3 +149,157 @@ Namespace My.Resources
         End Function
     End Class
 End Namespace
+
+Namespace My.Resources
+    ''' <summary>String resources of the wizard pages (Wizard/Pages), not in the resource file; each returns its own name.</summary>
+    Friend Module WizardPageResources
+        Friend ReadOnly Property ОбСтраницаПодключения() As String
+            Get
+                Return NameOf(ОбСтраницаПодключения)
+            End Get
+        End Property
+    End Module
+End Namespace
+
+Namespace Localization
+    ''' <summary>The task-type names the wizard pages compare with (FileVersionStatus); each returns its own name.</summary>
+    Public NotInheritable Class Resources
+        Private Sub New()
+        End Sub
+
+        Public Shared ReadOnly Property Windows_Task() As String
+            Get
+                Return NameOf(Windows_Task)
+            End Get
+        End Property
+    End Class
+End Namespace
+
+Namespace My.Resources
+    ''' <summary>String resources of the wizard's rules page (RulesPage), not in the resource file; each returns its own name.</summary>
+    Friend NotInheritable Class Wizard
+        Private Sub New()
+        End Sub
+
+        Friend Shared ReadOnly Property RulesError() As String
+            Get
+                Return NameOf(RulesError)
+            End Get
+        End Property
+    End Class
+
+    Friend NotInheritable Class [Global]
+        Private Sub New()
+        End Sub
+
+        Friend NotInheritable Class Commons
+            Private Sub New()
+            End Sub
+
+            Friend Shared ReadOnly Property CommonError() As String
+                Get
+                    Return NameOf(CommonError)
+                End Get
+            End Property
+        End Class
+    End Class
+End Namespace
+
+Namespace My.Resources
+    ''' <summary>String resources of the login dialog (SharePointConnection/LoginForm), not in the resource file; each returns its
+    ''' own name. (017's My.Resources.Resource is Friend to 017.)</summary>
+    Friend NotInheritable Class Resource
+        Private Sub New()
+        End Sub
+
+        Friend Shared ReadOnly Property BackSlash() As String
+            Get
+                Return NameOf(BackSlash)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property YourDescription() As String
+            Get
+                Return NameOf(YourDescription)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property YourSecret() As String
+            Get
+                Return NameOf(YourSecret)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ErrManadatoryField() As String
+            Get
+                Return NameOf(ErrManadatoryField)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ForwardSlash() As String
+            Get
+                Return NameOf(ForwardSlash)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CredentialsText() As String
+            Get
+                Return NameOf(CredentialsText)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property UserNameFormat() As String
+            Get
+                Return NameOf(UserNameFormat)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ChangeCredentialsTitle() As String
+            Get
+                Return NameOf(ChangeCredentialsTitle)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ChangeCredentialsText() As String
+            Get
+                Return NameOf(ChangeCredentialsText)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ErrorSettingCombobox() As String
+            Get
+                Return NameOf(ErrorSettingCombobox)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ErrorSettingComboboxDESCRIPTION() As String
+            Get
+                Return NameOf(ErrorSettingComboboxDESCRIPTION)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ErrorCouldNotGetCredentials() As String
+            Get
+                Return NameOf(ErrorCouldNotGetCredentials)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CurrentUser() As String
+            Get
+                Return NameOf(CurrentUser)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ExplicitCredentials() As String
+            Get
+                Return NameOf(ExplicitCredentials)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ProfileCredentials() As String
+            Get
+                Return NameOf(ProfileCredentials)
+            End Get
+        End Property
+    End Class
+End Namespace

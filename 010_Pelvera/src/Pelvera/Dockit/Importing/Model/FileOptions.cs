@@ -32,7 +32,12 @@ namespace Pelvera.Dockit.Importing.Model
             /// <summary>
             /// Creates a new file after setting the source file attributes
             /// </summary>
-            CreateNewFile
+            CreateNewFile,
+            /// <summary>027's wizard pages' names of Overwrite, DontOverwrite, CreateNewFile and CreateNewVersion.</summary>
+            OverwriteFile = Overwrite,
+            DoNotImport = DontOverwrite,
+            Rename = CreateNewFile,
+            Newversion = CreateNewVersion
         };
         /// <summary>
         /// Defines the options available when the latest version is under editing
@@ -50,7 +55,11 @@ namespace Pelvera.Dockit.Importing.Model
             /// <summary>
             /// Checkin the existing changes
             /// </summary>
-            CheckIn
+            CheckIn,
+            /// <summary>027's wizard pages' names of CheckIn (shown and saved as the check-in option) and Overwrite.</summary>
+            Unspecified = CheckIn,
+            CheckInAfterMigration = CheckIn,
+            OverwriteCheckOut = Overwrite
         };
         /// <summary>
         /// Defines the documnet status after importing the source.
