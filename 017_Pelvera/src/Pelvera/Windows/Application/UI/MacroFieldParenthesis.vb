@@ -23,6 +23,8 @@ Namespace Pelvera.Windows.Application.UI
         Separate
         Custom
         WindowsAPICodePack
+        ' 022's data viewer dialog names the thread pool (ReuseExistingThreadAlways) a thread queue.
+        usethreadqueue = ReuseExistingThreadAlways
     End Enum
 
 End Namespace
