@@ -7,9 +7,18 @@ namespace Pelvera.XPlica
     /// Folders and files where the migrator keeps its tasks, histories, mapping templates and settings: under
     /// the common application data folder (Pelvera\XPlica), or the folder named by PELVERA_DATA_ROOT. The
     /// template folders are those of on-premises or of Office 365 templates, as <see cref="IsO365Template"/> says.
+    /// All its members are static; 039's task settings pages also create an instance of it.
     /// </summary>
-    public static class TaskManagerBase
+    public class TaskManagerBase
     {
+        /// <summary>
+        /// Texts of the task manager that 039's task settings page reads (string-table texts; placeholders: their own names).
+        /// </summary>
+        public static class LocalText
+        {
+            public const string NewTask = nameof(NewTask);
+        }
+
         /// <summary>
         /// Selects the Office 365 template folders instead of the on-premises ones.
         /// </summary>

@@ -15,6 +15,10 @@ namespace Pelvera.XPlica
     /// </summary>
     public class DefaultReferenceMapping
     {
+        // The name of the default reference mapping profile, which 039's item options page stores when none is chosen
+        // (a string-table text; placeholder: its own name).
+        public const string DEFAULT_MAPPING_NAME = nameof(DEFAULT_MAPPING_NAME);
+
         private DataSet m_DefaultReferenceMappingProfilesDataset;
         private DataTable m_DefaultReferenceProfilesTable;
         private DataTable m_ReferenceMappingTable;

@@ -57,6 +57,14 @@ namespace Pelvera.XPlica
         /// Content type is taken from a column of the external metadata source (ListDetailsCache in 018).
         /// </summary>
         ExternalColumn,
+        // The names that 039's task wizard pages use; the content type page reads the option list's index + 1 as the value
+        // (AssignContent, ClearContent, AssignMetadata = 1, 2, 3).
+        NoChange = FromSource,
+        AlwaysUseDefault = FromSource,
+        AssignContent = FromSharePoint,
+        SpecificContentType = FromSharePoint,
+        ClearContent = DoNotImport,
+        AssignMetadata = MapToExisting
     }
 
     /// <summary>
@@ -105,6 +113,13 @@ namespace Pelvera.XPlica
         /// <summary>
         /// A date given in the task (018's runner, TaskRunnerCore.35 and .36).</summary>
         Specified,
+        // The names that 039's task wizard pages use.
+        None = NotApplicable,
+        NotAssigned = NotApplicable,
+        AssignFromSource = SharePointColumn,
+        AssignFromMetadataFile = ExternalColumn,
+        SpecificDate = Specified,
+        ImportString = Specified
     }
 
     /// <summary>
@@ -131,6 +146,10 @@ namespace Pelvera.XPlica
         /// <summary>
         /// A user given in the task (018's runner, TaskRunnerCore.36 and .37).</summary>
         Specified,
+        // The names that 039's task wizard pages use.
+        None = NotApplicable,
+        SpecificUser = Specified,
+        LookupFromAD = Specified
     }
 
     /// <summary>
@@ -175,7 +194,10 @@ namespace Pelvera.XPlica
         /// <summary>
         /// Common Check In Comments will not applied on imported items
         /// </summary>
-        DoNotImport
+        DoNotImport,
+        // The names that 039's task wizard pages use: a comment given in the task (SpecificComment) has no value here.
+        SpecificComment,
+        AlwaysUseDefault = FromSource
     }
 
     // Type of the Alternate value - File/Folder Created/Modified by/date

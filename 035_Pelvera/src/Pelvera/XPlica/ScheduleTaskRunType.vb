@@ -12,5 +12,12 @@ Namespace Pelvera.XPlica
         RunAtStartup = 5
         RunAtLogon = 6
         RunOnIdle = 7
+        ' The names that 039's batch task settings page uses.
+        Daily = RunDaily
+        Weekly = RunWeekly
+        Monthly = RunMonthly
+        MonthlyNthWeekDay = RunMonthlyDayOfWeek
+        Once = RunOnce
+        OnIdle = RunOnIdle
     End Enum
 End Namespace

@@ -274,6 +274,14 @@ Public NotInheritable Class MacroBuilderDialog
 
                         Me.ResultTextBox.SelectedText = My.Resources.resOpenFlowerBrace & Me.MacrotionaryView.FocusedItem.Text & My.Resources.resCloseFlowerBrace
 
+                    Case MacroFieldParenthesis.DoubleBrace
+
+                        Me.ResultTextBox.SelectedText = "{{" & Me.MacrotionaryView.FocusedItem.Text & "}}"
+
+                    Case MacroFieldParenthesis.Exclamation
+
+                        Me.ResultTextBox.SelectedText = "!" & Me.MacrotionaryView.FocusedItem.Text & "!"
+
                 End Select
 
             End If

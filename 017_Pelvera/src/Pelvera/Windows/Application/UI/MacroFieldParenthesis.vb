@@ -8,6 +8,9 @@ Namespace Pelvera.Windows.Application.UI
         AngleParenthesis
         SquareBrackets
         FlowerBraces
+        ' The styles that 039's task wizard pages ask for: a field in double braces or between exclamation marks.
+        DoubleBrace
+        Exclamation
     End Enum
 
     Public Enum ProcessStartThreadUsage
@@ -25,6 +28,8 @@ Namespace Pelvera.Windows.Application.UI
         WindowsAPICodePack
         ' 022's data viewer dialog names the thread pool (ReuseExistingThreadAlways) a thread queue.
         usethreadqueue = ReuseExistingThreadAlways
+        ' 039's item options page: a new thread, like every value but ReuseExistingThreadAlways.
+        UseSeparateThread = CreateNewThreadEverytime
     End Enum
 
 End Namespace

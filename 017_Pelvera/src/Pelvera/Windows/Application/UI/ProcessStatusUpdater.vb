@@ -32,7 +32,7 @@ Public Class ProcessStatusUpdater
     Private _supportsCancel As Boolean
     Private _threadUsage As ProcessStartThreadUsage = ProcessStartThreadUsage.CreateNewThreadEverytime
 
-    Public Sub StartProcess(ByVal parent As Object, ByVal processName As String, ByVal processStartInfo As Object)
+    Public Sub StartProcess(ByVal parent As Object, ByVal processName As String, Optional ByVal processStartInfo As Object = Nothing)
         Try
             ' Only ReuseExistingThreadAlways selects the thread pool. Every other value starts a
             ' dedicated thread.

@@ -29,6 +29,8 @@ namespace Pelvera.XPlica.Exporting.Model
             All = 0,
             Content = 1,
             None = 2,
+            // The names that 039's task wizard pages use.
+            Specify = None
         }
     }
 }

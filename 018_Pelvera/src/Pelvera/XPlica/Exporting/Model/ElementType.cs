@@ -4,6 +4,11 @@ namespace Pelvera.XPlica.Exporting.Model
     {
         Feature,
         Columns,
-        Views
+        Views,
+        // The names that 039's task wizard pages use.
+        Column = Columns,
+        SharePointListColumn = Columns,
+        SharePointListView = Views,
+        FeatureExclusion = Feature
     }
 }

@@ -5,6 +5,15 @@ namespace Pelvera.XPlica.Exporting.Model
         DoNotExport,
         ExportAllUserDefined,
         ExportSelected,
-        DoNotExportExcludedColumns
+        DoNotExportExcludedColumns,
+        // The names that 039's task wizard pages use.
+        _False = DoNotExport,
+        NO = DoNotExport,
+        ExportAllSharePointColumns = ExportAllUserDefined,
+        ExportAllExceptSystemColumns = ExportAllUserDefined,
+        ExportSelectedSharePointColumns = ExportSelected,
+        ExportSelectedColumns = ExportSelected,
+        SELECTED = ExportSelected,
+        ExcludeSharePointColumns = DoNotExportExcludedColumns
     }
 }

@@ -27,7 +27,9 @@ namespace Pelvera.XPlica.Exporting.Model
         {
             LeaveAsIs,
             Overwrite,
-            CheckIn
+            CheckIn,
+            // The names that 039's task wizard pages use.
+            OverWriteVerision = Overwrite
         }
 
         public enum DocumentStatusOptions
@@ -52,7 +54,13 @@ namespace Pelvera.XPlica.Exporting.Model
             Overwrite,
             CreateNewVersion,
             NewVersions,
-            PrependOrAppend
+            PrependOrAppend,
+            // The names that 039's task wizard pages use.
+            DonotOverWrite = DontOverwrite,
+            Skip = DontOverwrite,
+            CreateNewVersionNewFile = NewVersions,
+            CreateWithNewFileName = PrependOrAppend,
+            Begin = PrependOrAppend
         }       
 
         public enum ExportVersionType

@@ -4,6 +4,10 @@ namespace Pelvera.XPlica.Exporting.Model
     {
         DoNotAddNewValues,
         AlwaysAddNewValues,
-        UseSharePointDefault
+        UseSharePointDefault,
+        // The names that 039's task wizard pages use.
+        None = DoNotAddNewValues,
+        AllowFillIn = AlwaysAddNewValues,
+        PreserveAllSettings = UseSharePointDefault
     }
 }

@@ -3,6 +3,8 @@ namespace Pelvera.XPlica.Exporting.Model
     public enum ItemActionOptions
     {
         CreateNew,
-        Update
+        Update,
+        // The names that 039's task wizard pages use.
+        Create = CreateNew
     }
 }

@@ -31,7 +31,10 @@ namespace Pelvera.XPlica.Exporting.Model
             Skip = 0,
             Overwrite = 1,
             CreateNewVersion = 2,
-            CreateNew = 3
+            CreateNew = 3,
+            // The names that 039's task wizard pages use.
+            Overwrite_Change = Overwrite,
+            Begin = CreateNew
         }
 
         public ItemOptions()

@@ -3,6 +3,9 @@ namespace Pelvera.XPlica.Exporting.Model
     public enum MappingOptions
     {
         UseDefault,
-        UseTemplate
+        UseTemplate,
+        // The names that 039's task wizard pages use.
+        ColumnMapping = UseTemplate,
+        SharePointUsers = UseTemplate
     }
 }

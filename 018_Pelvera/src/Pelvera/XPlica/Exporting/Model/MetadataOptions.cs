@@ -5,6 +5,8 @@ namespace Pelvera.XPlica.Exporting.Model
         DoNotImport,
         ImportAll,
         ImportSelected,
-        IgnoreSelected
+        IgnoreSelected,
+        // The names that 039's task wizard pages use.
+        AllFields = ImportAll
     }
 }

@@ -21,7 +21,10 @@ namespace Pelvera.XPlica.Exporting.Model
             DontOverwrite,
             Overwrite,
             // Existing views keep their settings and take the source's values in addition (018's runner .25).
-            AppendSourceValuesToTheExistingValues
+            AppendSourceValuesToTheExistingValues,
+            // The names that 039's task wizard pages use (Askme: the choice is left to the run).
+            Ignore = DontOverwrite,
+            Askme = AppendSourceValuesToTheExistingValues + 1
         }
 
         /// <summary>

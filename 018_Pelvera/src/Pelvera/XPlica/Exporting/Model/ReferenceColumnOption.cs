@@ -4,6 +4,8 @@ namespace Pelvera.XPlica.Exporting.Model
     {
         UseCommonReference,
         UseSpecificReference,
-        UseDefaultTemplate
+        UseDefaultTemplate,
+        // The names that 039's task wizard pages use.
+        DatabaseColumnDefaultValue = UseDefaultTemplate
     }
 }

@@ -21,6 +21,9 @@ namespace Pelvera.XPlica.Exporting.Model
             Yes = 0,
             No = 1,
             CurrentJob = Yes,
+            // The names that 039's task wizard pages use.
+            NA = No,
+            none = No
         }
     }
 }

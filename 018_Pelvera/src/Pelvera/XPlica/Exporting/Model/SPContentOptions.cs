@@ -42,20 +42,28 @@ namespace Pelvera.XPlica.Exporting.Model
         public enum AlertOptions
         {
             DoNotMigrate = 0,
-            Migrate = 1
+            Migrate = 1,
+            // The names that 039's task wizard pages use.
+            DoesMigrateAlerts = Migrate,
+            DontMigrateAlerts = DoNotMigrate
         }
 
         public enum AlertsConflict
         {
             Skip = 0,
             Merge = 1,
-            Replace = 2
+            Replace = 2,
+            // The names that 039's task wizard pages use (Askme: the choice is left to the run).
+            Askme
         }
 
         public enum WorkflowSettings
         {
             DoNotMigrate = 0,
-            Migrate = 1
+            Migrate = 1,
+            // The names that 039's task wizard pages use.
+            DoesMigrateWorkflows = Migrate,
+            DontMigrateAnyWorkflows = DoNotMigrate
         }
 
         public enum WorkflowTypes
@@ -64,7 +72,10 @@ namespace Pelvera.XPlica.Exporting.Model
             List = 1,
             Both = 2,
             // No workflow type chosen (018's runners .13 and .15 test for it).
-            None = 3
+            None = 3,
+            // The names that 039's task wizard pages use.
+            SiteOnly = Site,
+            ListOnly = List
         }
 
         /// <summary>
@@ -73,7 +84,9 @@ namespace Pelvera.XPlica.Exporting.Model
         public enum WorkflowsConflict
         {
             Skip = 0,
-            Replace = 1
+            Replace = 1,
+            // The names that 039's task wizard pages use (Askme: the choice is left to the run).
+            Askme
         }
     }
 }

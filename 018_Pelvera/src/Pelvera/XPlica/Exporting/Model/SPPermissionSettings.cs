@@ -46,7 +46,10 @@ namespace Pelvera.XPlica.Exporting.Model
             DoNotMigrate = 1,
             // The names that 039's permissions page uses.
             yes = Migrate,
-            no = DoNotMigrate
+            no = DoNotMigrate,
+            // The names that 039's task wizard pages use.
+            MigratePermission = Migrate,
+            DontMigratePermission = DoNotMigrate
         }
 
         public enum updateObjectsOption
@@ -56,7 +59,9 @@ namespace Pelvera.XPlica.Exporting.Model
             Overwrite = 2,
             doNotUpdateIfAvailable = Ignore,
             updateIfAvailable = Update,
-            OverWriteIfAvailable = Overwrite
+            OverWriteIfAvailable = Overwrite,
+            // The names that 039's task wizard pages use.
+            AlwasyUpdate = Update
         }
 
         public enum ListInheritanceOption
@@ -77,7 +82,12 @@ namespace Pelvera.XPlica.Exporting.Model
             Site = 0,
             List = 1,
             Both = 2,
-            None = 3
+            None = 3,
+            // The names that 039's task wizard pages use.
+            SiteOption = Site,
+            ListOption = List,
+            SiteAndListOption = Both,
+            NoOption = None
         }
     }
 }

@@ -31,19 +31,28 @@ namespace Pelvera.XPlica.Exporting.Model
         public enum MasterPageOptions
         {
             Migrate = 0,
-            DoNotMigrate = 1
+            DoNotMigrate = 1,
+            // The names that 039's task wizard pages use.
+            DoesMigrateMasterPages = Migrate,
+            DontMigrateMasterPages = DoNotMigrate
         }
 
         public enum HomePageOptions
         {
             AssignFromSource = 0,
-            DestinationDefault = 1
+            DestinationDefault = 1,
+            // The names that 039's task wizard pages use.
+            DoesMigrateHomePages = AssignFromSource,
+            DontMigrateHomePages = DestinationDefault
         }
 
         public enum ThemeOptions
         {
             Migrate = 0,
-            DoNotMigrate = 1
+            DoNotMigrate = 1,
+            // The names that 039's task wizard pages use.
+            DoesMigrateThemes = Migrate,
+            DontMigrateThemes = DoNotMigrate
         }
     }
         /// <summary>

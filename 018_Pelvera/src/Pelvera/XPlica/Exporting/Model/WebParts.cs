@@ -24,7 +24,10 @@ namespace Pelvera.XPlica.Exporting.Model
 			/// <summary>
             /// Do not include the content management webparts..
 			/// </summary>
-			DoNotMigrate
+			DoNotMigrate,
+		    // The names that 039's task wizard pages use.
+		    MigrateWebparts = Migrate,
+		    DontMigrateWebparts = DoNotMigrate
 		}
 
         /// <summary>
@@ -50,8 +53,12 @@ namespace Pelvera.XPlica.Exporting.Model
             /// <summary>
             /// User with out specifing what type of webpart has to be migrated. 
             /// </summary>
-            None
-
+            None,
+            // The names that 039's task wizard pages use.
+            SiteOption = Site,
+            ListOption = List,
+            AllWebpart = Both,
+            NoOption = None
         }
         /// <summary>
         /// This enum is used to differentate what are the actuions to be performed when the same page is retained. 
@@ -71,9 +78,9 @@ namespace Pelvera.XPlica.Exporting.Model
             /// <summary>
             /// User chooses to retain the webpart with retaining and dragging it to zone. 
             /// </summary>
-            Retain
-            
-
+            Retain,
+            // The names that 039's task wizard pages use (Askme: the choice is left to the run).
+            AskMe
         }
 		/// <summary>
 		/// Unlike the fields below, the WebpartOptions fields have no initializer and take the

@@ -129,6 +129,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Online
         OAuth2
         WebLogin
+        ' 039's task settings page names the first (default) mode of its list so.
+        sharepointsamples = [Default]
     End Enum
 
     Public Enum RemoteObjectType

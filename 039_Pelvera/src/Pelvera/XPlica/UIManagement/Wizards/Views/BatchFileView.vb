@@ -321,13 +321,13 @@ Public Class BatchFileView
                 ' Skip is tested before CreateNewVersion and Begin, and either the item or the
                 ' file option is enough to match. Save writes the same value to both. If none
                 ' match, the designer defaults (Merge and Skip) stay selected.
-                If _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Skip Or _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.Skip Then
+                If _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Skip Or _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.Skip Then
                     chkMerge.Checked = True
                     SkipRadioButton.Checked = True
-                ElseIf _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.CreateNewVersion Or _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.CreateNewVersion Then
+                ElseIf _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.CreateNewVersion Or _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersion Then
                     chkMerge.Checked = True
                     rdbNewVersion.Checked = True
-                ElseIf _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Begin Or _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.Begin Then
+                ElseIf _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Begin Or _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.Begin Then
                     chkMerge.Checked = True
                     rdbDoNotOverwriteList.Checked = True
                 End If
@@ -393,7 +393,7 @@ Public Class BatchFileView
                 ElseIf rdbDoNotOverwrite.Checked Then  'Remove the  content existing in the list
                     _taskSettings.SiteOptions.ReplaceAvailableList = False
                     _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Begin
-                    _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.Begin
+                    _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.Begin
                     _taskSettings.IsImportList = False
                 ElseIf rdbRetainList.Checked Then
                     _taskSettings.SiteOptions.ReplaceAvailableList = False
@@ -420,13 +420,13 @@ Public Class BatchFileView
             If chkMerge.Checked Then
                 If SkipRadioButton.Checked Then
                     _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Skip
-                    _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.Skip
+                    _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.Skip
                 ElseIf rdbNewVersion.Checked Then
                     _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.CreateNewVersion
-                    _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.CreateNewVersion
+                    _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersion
                 ElseIf rdbDoNotOverwriteList.Checked Then
                     _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Begin
-                    _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.Begin
+                    _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.Begin
                 End If
             End If
 

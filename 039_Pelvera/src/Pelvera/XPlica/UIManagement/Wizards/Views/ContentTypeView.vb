@@ -351,7 +351,7 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
         ''' and 2 for AssignMetadata. Reordering or inserting items changes which option is stored.
         ''' </summary>
         Private Sub LoadContentTypeOptions()
-            Dim taskType As TaskType = _taskSettings.TaskType
+            Dim taskType As String = _taskSettings.TaskType
 
             FolderContentTypeOptions.Items.Clear()
             FolderContentTypeOptions.Items.Add(My.Resources.RETAIN_CONTENT_TYPE)

@@ -38,19 +38,19 @@ Friend Class FileOptionsView
             End If
             ' If Option matches no case, the radio buttons keep their current state.
             Select Case Me._taskSettings.FileOptions.Option
-                Case Model.FileOptions.ExistingFileSettingsOptions.DonotOverWrite
+                Case Exporting.Model.FileOptions.ExistingFileSettingsOptions.DonotOverWrite
                     Me.DonotOverwriteFileRadioButton.Checked = True
                     Exit Select
-                Case Model.FileOptions.ExistingFileSettingsOptions.OverWrite
+                Case Exporting.Model.FileOptions.ExistingFileSettingsOptions.OverWrite
                     Me.OverwriteFileRadioButton.Checked = True
                     Exit Select
-                Case Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersion
+                Case Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersion
                     Me.CreateNewVersionRadioButton.Checked = True
                     Exit Select
-                Case Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersionNewFile
+                Case Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersionNewFile
                     Me.NewVersionOption.Checked = True
                     Exit Select
-                Case Model.FileOptions.ExistingFileSettingsOptions.CreateWithNewFileName
+                Case Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateWithNewFileName
                     ' Setting Checked here raises newFileNameOption_CheckedChanged, which enables
                     ' AppendPanel again after the earlier check.
                     Me.newFileNameOption.Checked = True
@@ -61,13 +61,13 @@ Friend Class FileOptionsView
                     Exit Select
             End Select
             Select Case Me._taskSettings.FileOptions.UserCheckedOutAction
-                Case Model.FileOptions.CheckedOutUserOptions.LeaveAsIs
+                Case Exporting.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs
                     Me.CULeaveAsIsOption.Checked = True
                     Exit Select
-                Case Model.FileOptions.CheckedOutUserOptions.OverWriteVerision
+                Case Exporting.Model.FileOptions.CheckedOutUserOptions.OverWriteVerision
                     Me.CUOverwriteOption.Checked = True
                     Exit Select
-                Case Model.FileOptions.CheckedOutUserOptions.Checkin
+                Case Exporting.Model.FileOptions.CheckedOutUserOptions.Checkin
                     Me.CUCheckinOption.Checked = True
                     Exit Select
             End Select
@@ -88,27 +88,27 @@ Friend Class FileOptionsView
             ' PrependText and AppendText are only written for the renamed-copy option; any other
             ' choice keeps their earlier values.
             If (Me.DonotOverwriteFileRadioButton.Checked = True) Then
-                Me._taskSettings.FileOptions.Option = Model.FileOptions.ExistingFileSettingsOptions.DonotOverWrite
+                Me._taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.DonotOverWrite
             ElseIf (Me.OverwriteFileRadioButton.Checked = True) Then
-                Me._taskSettings.FileOptions.Option = Model.FileOptions.ExistingFileSettingsOptions.OverWrite
+                Me._taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.OverWrite
             ElseIf Me.newFileNameOption.Checked Then
-                Me._taskSettings.FileOptions.Option = Model.FileOptions.ExistingFileSettingsOptions.CreateWithNewFileName
+                Me._taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateWithNewFileName
                 Me._taskSettings.FileOptions.PrependText = Me.txtPrepend.Text
                 Me._taskSettings.FileOptions.AppendText = Me.txtAppend.Text
             Else
                 ' UserCheckedOutAction is only saved for Merge and new version, the two options
                 ' that enable the checked-out group; Skip, Replace and rename leave it unchanged.
                 If Me.NewVersionOption.Checked Then
-                    Me._taskSettings.FileOptions.Option = Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersionNewFile
+                    Me._taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersionNewFile
                 ElseIf Me.CreateNewVersionRadioButton.Checked Then
-                    Me._taskSettings.FileOptions.Option = Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersion
+                    Me._taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersion
                 End If
                 If Me.CULeaveAsIsOption.Checked Then
-                    Me._taskSettings.FileOptions.UserCheckedOutAction = Model.FileOptions.CheckedOutUserOptions.LeaveAsIs
+                    Me._taskSettings.FileOptions.UserCheckedOutAction = Exporting.Model.FileOptions.CheckedOutUserOptions.LeaveAsIs
                 ElseIf Me.CUOverwriteOption.Checked Then
-                    Me._taskSettings.FileOptions.UserCheckedOutAction = Model.FileOptions.CheckedOutUserOptions.OverWriteVerision
+                    Me._taskSettings.FileOptions.UserCheckedOutAction = Exporting.Model.FileOptions.CheckedOutUserOptions.OverWriteVerision
                 ElseIf Me.CUCheckinOption.Checked Then
-                    Me._taskSettings.FileOptions.UserCheckedOutAction = Model.FileOptions.CheckedOutUserOptions.Checkin
+                    Me._taskSettings.FileOptions.UserCheckedOutAction = Exporting.Model.FileOptions.CheckedOutUserOptions.Checkin
                 End If
             End If
         Catch ex As Exception
@@ -203,7 +203,7 @@ Friend Class FileOptionsView
 
     Private Sub InvalidateControls()
         ' Same rule as in FileOptions_CheckedChanged, but based on the saved Option.
-        Dim isEnabled As Boolean = If(Me._taskSettings.FileOptions.Option = Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersion Or Me._taskSettings.FileOptions.Option = Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersionNewFile, True, False)
+        Dim isEnabled As Boolean = If(Me._taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersion Or Me._taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateNewVersionNewFile, True, False)
         Me.CurrentUserCheckedOutGroupBox.Enabled = isEnabled
         Me.CurrentUserCheckedOutGroupBox.Enabled = isEnabled
         String.IsNullOrEmpty(Me._taskSettings.Lookup.MetadataFile)

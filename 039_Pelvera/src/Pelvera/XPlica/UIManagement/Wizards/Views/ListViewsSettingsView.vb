@@ -11,7 +11,7 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
         Implements IWizardViewTransition
 
         Private _taskSettings As TaskSettings
-        Private _metadata As MetadataSettings
+        Private _metadata As Exporting.Model.MetadataSettings
 
         Friend Sub New(ByVal viewName As String, ByVal settings As TaskSettings)
             MyBase.New(viewName)
@@ -79,9 +79,9 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
                 End Select
 
                 Select Case _metadata.viewOption
-                    Case MetadataSettings.ExistingViewSettingsOptions.Ignore
+                    Case Exporting.Model.MetadataSettings.ExistingViewSettingsOptions.Ignore
                         Me.DonotOverwriteOption.Checked = True
-                    Case MetadataSettings.ExistingViewSettingsOptions.Overwrite
+                    Case Exporting.Model.MetadataSettings.ExistingViewSettingsOptions.Overwrite
                         Me.OverwriteViewOption.Checked = True
                 End Select
             Catch ex As Exception
@@ -144,9 +144,9 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
                 ' stored viewOption keeps its earlier value.
                 If Me.OverwriteViewOption.Enabled Then
                     If Me.DonotOverwriteOption.Checked Then
-                        _taskSettings.Metadata.viewOption = MetadataSettings.ExistingViewSettingsOptions.Ignore
+                        _taskSettings.Metadata.viewOption = Exporting.Model.MetadataSettings.ExistingViewSettingsOptions.Ignore
                     Else
-                        _taskSettings.Metadata.viewOption = MetadataSettings.ExistingViewSettingsOptions.Overwrite
+                        _taskSettings.Metadata.viewOption = Exporting.Model.MetadataSettings.ExistingViewSettingsOptions.Overwrite
                     End If
                 End If
 

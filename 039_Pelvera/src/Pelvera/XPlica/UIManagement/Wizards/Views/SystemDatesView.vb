@@ -379,7 +379,7 @@ Friend Class SystemDatesView
             End If
         Catch ex As Exception
             ' After an exception is logged, the page is treated as valid.
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(VIEW_NAME, VALIDATE, ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(VIEW_NAME, NameOf(Validate), ex.Message)
         End Try
         Return True
     End Function
@@ -517,7 +517,7 @@ Friend Class SystemDatesView
             End If
 
         Catch ex As Exception
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(VIEW_NAME, VALIDATE, ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(VIEW_NAME, NameOf(Validate), ex.Message)
         Finally
             MyBase.Save()
         End Try
@@ -742,7 +742,7 @@ Friend Class SystemDatesView
             If sender.Items.Count > 0 Then sender.SelectedIndex = index
         Catch ex As Exception
             ' An exception is logged and the list's current selection is kept.
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(LOAD, NAVIGATION, ex.Message)
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(Load), NAVIGATION, ex.Message)
         End Try
     End Sub
 End Class

@@ -108,7 +108,7 @@ Partial Public Class TaskSettingsBatchView
         End Get
     End Property
 
-    Public Sub UpdateView() Implements IWizardViewTransition.UpdateView
+    Public Sub UpdateView()
 
         ' Only a dynamic batch subtask that is not an export, and that has no retry configured,
         ' loses Run Later and Schedule. Every other task type keeps all three run options.
@@ -129,7 +129,7 @@ Partial Public Class TaskSettingsBatchView
         If Not _isPartialLoad Then
             ' This replaces the settings passed to the constructor with the navigator's current
             ' copy. Everything below reads and writes that copy.
-            _taskSettings = Navigator.TaskSettings
+            _taskSettings = CType(Navigator, ITaskContext).TaskSettings
 
             ' This must follow DeserializeActiveGroups, because it selects among the items that
             ' call has just loaded.
@@ -307,7 +307,7 @@ Partial Public Class TaskSettingsBatchView
         End If
     End Sub
 
-    Public Function DoesPageContainValidData() As Boolean Implements IWizardViewTransition.DoesPageContainValidData
+    Public Function DoesPageContainValidData() As Boolean
         Dim taskManager As New TaskManagerBase
         Dim caption As String = ExportTaskCaption
         ' Marking the view dirty before any check makes the following Save go through the full
@@ -789,7 +789,7 @@ Partial Public Class TaskSettingsBatchView
                     For Each oXmlElement As XmlElement In oXmlElementList
                         Dim catvalue As String = oXmlElement.Attributes(attCat).Value
                         If catvalue = _taskSettings.Category Then
-                            Dim writernew As XmlWriter
+                            Dim writernew As System.Xml.XmlWriter
 
                             writernew = oXmlDocument.DocumentElement.GetElementsByTagName(enumHash)(intIndex).CreateNavigator().AppendChild()
                             writernew.WriteElementString(tagTask, _taskSettings.TaskName)
@@ -826,7 +826,7 @@ Partial Public Class TaskSettingsBatchView
 
     Public Overrides Sub Initialize()
         MyBase.Initialize()
-        _taskSettings = Navigator.TaskSettings
+        _taskSettings = CType(Navigator, ITaskContext).TaskSettings
     End Sub
 
     Public Overrides Sub Load()

@@ -651,7 +651,7 @@ Public Class TaskSettingsView
                         ' A group without the title attribute makes Value throw, which stops the
                         ' save for the whole file.
                         If node.Attributes(FileConstants.Title).Value = _taskSettings.Category Then
-                            Dim writer As XmlWriter = document.DocumentElement.GetElementsByTagName(FileConstants.Group)(index).CreateNavigator.AppendChild
+                            Dim writer As System.Xml.XmlWriter = document.DocumentElement.GetElementsByTagName(FileConstants.Group)(index).CreateNavigator.AppendChild
                             writer.WriteElementString(FileConstants.Task, _taskSettings.TaskName)
                             writer.Flush()
                             ' The writer from AppendChild adds its content to the document only

@@ -556,13 +556,13 @@ Friend Class WebPageSettingsView
         End Get
     End Property
 
-    ReadOnly Property SupportsCancel() As Boolean Implements Pelvera.Windows.Application.UI.IWizard.SupportsCancel
+    ReadOnly Property SupportsCancel() As Boolean Implements Pelvera.Windows.Application.UI.IWizardView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    ReadOnly Property SupportsFinish() As Boolean Implements Pelvera.Windows.Application.UI.IWizard.SupportsFinish
+    ReadOnly Property SupportsFinish() As Boolean Implements Pelvera.Windows.Application.UI.IWizardView.SupportsFinish
         Get
             ' Or evaluates both sides. Finish is offered on the last page, and on any page when
             ' TaskWizardManager reports the wizard object as not new.
@@ -570,7 +570,7 @@ Friend Class WebPageSettingsView
         End Get
     End Property
 
-    ReadOnly Property SupportsNext() As Boolean Implements Pelvera.Windows.Application.UI.IWizard.SupportsNext
+    ReadOnly Property SupportsNext() As Boolean Implements Pelvera.Windows.Application.UI.IWizardView.SupportsNext
         Get
             Return Me.Navigator.NextViewName <> String.Empty
         End Get

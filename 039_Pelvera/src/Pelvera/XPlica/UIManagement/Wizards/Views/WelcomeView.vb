@@ -239,7 +239,7 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
             Catch ex As Exception
                 ' Only the message is logged and the exception is not rethrown, so a failure here
                 ' never stops the wizard from showing this page.
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName.WelcomeView, System.Reflection.MethodBase.GetCurrentMethod(), ex.Message)
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(ModuleName.WelcomeView, System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message)
             Finally
                 ' Runs in Finally, so the label is set and the base Load still happens even when
                 ' building the text fails. In that case the label shows whatever was appended

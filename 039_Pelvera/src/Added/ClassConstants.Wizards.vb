@@ -1,0 +1,126 @@
+' Class constants of the task wizard's pages that their files read and no file holds (string-table texts): each is
+' its own name (placeholder).
+
+Namespace Pelvera.XPlica.UIManagement.Wizards.Views
+
+    Partial Class BatchFileView
+        Private Const [ExcelFileExtension] As String = NameOf([ExcelFileExtension])
+        Private Const [ExcelFileExtensionXLSX] As String = NameOf([ExcelFileExtensionXLSX])
+        Private Const [ImportUserProfileToSPOMenu] As String = NameOf([ImportUserProfileToSPOMenu])
+        Private Const [LibrariesMenu] As String = NameOf([LibrariesMenu])
+        Private Const [LiveListsTaskMenu] As String = NameOf([LiveListsTaskMenu])
+        Private Const [OneNoteNotebooksTaskMenu] As String = NameOf([OneNoteNotebooksTaskMenu])
+    End Class
+
+    Partial Class DocumentVersioningView
+        Private Const [LoadFailure] As String = NameOf([LoadFailure])
+        Private Const [SaveFailure] As String = NameOf([SaveFailure])
+    End Class
+
+    Partial Class ItemOptionsView
+        Private Const [AlternateFileMaskRequired] As String = NameOf([AlternateFileMaskRequired])
+        Private Const [AlternateFileMaskResource] As String = NameOf([AlternateFileMaskResource])
+        Private Const [AlternateFileNameRequired] As String = NameOf([AlternateFileNameRequired])
+        Private Const [AlternateFileNameResource] As String = NameOf([AlternateFileNameResource])
+        Private Const [DC_Attachments] As String = NameOf([DC_Attachments])
+        Private Const [DC_VersionNames] As String = NameOf([DC_VersionNames])
+        Private Const [DC_Versions] As String = NameOf([DC_Versions])
+        Private Const [LoadErrorText] As String = NameOf([LoadErrorText])
+        Private Const [PageTitle] As String = NameOf([PageTitle])
+        Private Const [SaveErrorText] As String = NameOf([SaveErrorText])
+        Private Const [SecureSiteMapPageDetailsHyperLink] As String = NameOf([SecureSiteMapPageDetailsHyperLink])
+        Private Const [SecureSiteMapPageParentHyperLink] As String = NameOf([SecureSiteMapPageParentHyperLink])
+    End Class
+
+    Partial Class MappingView
+        Private Const [AdministratorsConst] As String = NameOf([AdministratorsConst])
+        Private Const [AdministratorsPermissionConst] As String = NameOf([AdministratorsPermissionConst])
+        Private Const [ChooseTemplateNameConst] As String = NameOf([ChooseTemplateNameConst])
+        Private Const [ColumnMappingValue] As String = NameOf([ColumnMappingValue])
+        Private Const [ColumnMappingValueLookup] As String = NameOf([ColumnMappingValueLookup])
+        Private Const [CurrentDate] As String = NameOf([CurrentDate])
+        Private Const [DefaultTemplateName] As String = NameOf([DefaultTemplateName])
+        Private Const [DefiningOptions] As String = NameOf([DefiningOptions])
+        Private Const [DocumentConst] As String = NameOf([DocumentConst])
+        Private Const [EditConst] As String = NameOf([EditConst])
+        Private Const [ErrMsg] As String = NameOf([ErrMsg])
+        Private Const [ErrorWhileCreationConst] As String = NameOf([ErrorWhileCreationConst])
+        Private Const [GetMappingTemplatesConst] As String = NameOf([GetMappingTemplatesConst])
+        Private Const [InitialDate] As String = NameOf([InitialDate])
+        Private Const [InValidFolderConst] As String = NameOf([InValidFolderConst])
+        Private Const [LoadErrMsgConst] As String = NameOf([LoadErrMsgConst])
+        Private Const [ManageTemplatesConst] As String = NameOf([ManageTemplatesConst])
+        Private Const [MembersofTeam] As String = NameOf([MembersofTeam])
+        Private Const [MembersofTeamGroupConst] As String = NameOf([MembersofTeamGroupConst])
+        Private Const [MembersofTeamPermissionConst] As String = NameOf([MembersofTeamPermissionConst])
+        Private Const [MigratedbyXplica] As String = NameOf([MigratedbyXplica])
+        Private Const [MyCredentialConst] As String = NameOf([MyCredentialConst])
+        Private Const [NoTemplateLoad] As String = NameOf([NoTemplateLoad])
+        Private Const [NoTemplateSelectedConst] As String = NameOf([NoTemplateSelectedConst])
+        Private Const [NoTemplateselectUser] As String = NameOf([NoTemplateselectUser])
+        Private Const [ParticularUser] As String = NameOf([ParticularUser])
+        Private Const [ReadOnlyConst] As String = NameOf([ReadOnlyConst])
+        Private Const [ReadOnlyGroupConst] As String = NameOf([ReadOnlyGroupConst])
+        Private Const [SaveErrMsgConst] As String = NameOf([SaveErrMsgConst])
+        Private Const [SettingsFileExtentionConst] As String = NameOf([SettingsFileExtentionConst])
+        Private Const [TempExtenForMapping] As String = NameOf([TempExtenForMapping])
+        Private Const [TheSystem] As String = NameOf([TheSystem])
+        Private Const [TodayConst] As String = NameOf([TodayConst])
+        Private Const [VerifyUserName] As String = NameOf([VerifyUserName])
+        Private Const [WarningMsgBoxCaptionConst] As String = NameOf([WarningMsgBoxCaptionConst])
+    End Class
+
+    Partial Class SystemDatesView
+        Private Const [DateAssignFromMetadata] As String = NameOf([DateAssignFromMetadata])
+        Private Const [DateCreatedDate] As String = NameOf([DateCreatedDate])
+        Private Const [DateTextOption] As String = NameOf([DateTextOption])
+        Private Const [DefaultCreatedDateField] As String = NameOf([DefaultCreatedDateField])
+        Private Const [DefaultLastUpdatedDateField] As String = NameOf([DefaultLastUpdatedDateField])
+        Private Const [DefaultModifiedDateField] As String = NameOf([DefaultModifiedDateField])
+        Private Const [LastUpdatedTextOption] As String = NameOf([LastUpdatedTextOption])
+        Private Const [MODULE_NAME] As String = NameOf([MODULE_NAME])
+        Private Const [NAVIGATION] As String = NameOf([NAVIGATION])
+        Private Const [ReqDBLastUpdatedDateMsg] As String = NameOf([ReqDBLastUpdatedDateMsg])
+        Private Const [ReqFileCreatedDateMsg] As String = NameOf([ReqFileCreatedDateMsg])
+        Private Const [ReqFileModifiedDateMsg] As String = NameOf([ReqFileModifiedDateMsg])
+        Private Const [ReqModifiedDateMsg] As String = NameOf([ReqModifiedDateMsg])
+        Private Const [ReqSystemDateMsg] As String = NameOf([ReqSystemDateMsg])
+        Private Const [VIEW_NAME] As String = NameOf([VIEW_NAME])
+    End Class
+
+    Partial Class TaskSettingsBatchView
+        Private Const [allFoldersListText] As String = NameOf([allFoldersListText])
+        Private Const [allFoldersText] As String = NameOf([allFoldersText])
+        Private Const [attCat] As String = NameOf([attCat])
+        Private Const [CATEGORIES] As String = NameOf([CATEGORIES])
+        Private Const [DestinationLogName] As String = NameOf([DestinationLogName])
+        Private Const [enumHash] As String = NameOf([enumHash])
+        Private Const [ErrorCaption23] As String = NameOf([ErrorCaption23])
+        Private Const [ErrorCaption32] As String = NameOf([ErrorCaption32])
+        Private Const [ErrorCaption33] As String = NameOf([ErrorCaption33])
+        Private Const [ErrorCaption34] As String = NameOf([ErrorCaption34])
+        Private Const [ErrorCaption35] As String = NameOf([ErrorCaption35])
+        Private Const [ErrorCaption36] As String = NameOf([ErrorCaption36])
+        Private Const [ErrorCaption37] As String = NameOf([ErrorCaption37])
+        Private Const [ErrorCaption38] As String = NameOf([ErrorCaption38])
+        Private Const [ErrorCaption39] As String = NameOf([ErrorCaption39])
+        Private Const [ErrorCaption40] As String = NameOf([ErrorCaption40])
+        Private Const [ErrorCaption41] As String = NameOf([ErrorCaption41])
+        Private Const [ErrorCaption42] As String = NameOf([ErrorCaption42])
+        Private Const [ErrorCaption43] As String = NameOf([ErrorCaption43])
+        Private Const [ErrorMessage4] As String = NameOf([ErrorMessage4])
+        Private Const [ErrorMessage6] As String = NameOf([ErrorMessage6])
+        Private Const [ErrorMessageTask1] As String = NameOf([ErrorMessageTask1])
+        Private Const [ExportTaskCaption] As String = NameOf([ExportTaskCaption])
+        Private Const [HiddenPasswordValue] As String = NameOf([HiddenPasswordValue])
+        Private Const [MonthDayDelimiter] As String = NameOf([MonthDayDelimiter])
+        Private Const [ScheduleTaskRunnerFileName] As String = NameOf([ScheduleTaskRunnerFileName])
+        Private Const [SourceLogName] As String = NameOf([SourceLogName])
+        Private Const [tagTask] As String = NameOf([tagTask])
+        Private Const [USE_LOGGED_ON_USER_CONTEXT] As String = NameOf([USE_LOGGED_ON_USER_CONTEXT])
+        Private Const [USE_SPECIFIED_USER_CONTEXT] As String = NameOf([USE_SPECIFIED_USER_CONTEXT])
+        Private Const [UserNameSeparator] As String = NameOf([UserNameSeparator])
+        Private Const [WindowsTaskPassword] As String = NameOf([WindowsTaskPassword])
+    End Class
+
+End Namespace
