@@ -4,6 +4,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     {
         Skip,
         Merge,
-        Replace
+        Replace,
+        // The structure the site template gives (039's SiteTraversalForm starts with it).
+        Template
     }
 }
