@@ -41,3 +41,40 @@ Namespace usynL
     End Class
 
 End Namespace
+
+' The activity-log contracts of the migrator's task views: the task run page (ExportWizard.TaskRunView) opens the
+' activity viewer (MetadataViewer.TaskActivityForm) with a log entry (ActivityLogExport.ActivityLogEntry) and a log
+' table (ActivityLogExport.ActivityLogReport2). They are part 012's App.Core activity-log contracts under the names
+' these screens use, with the members the screens add.
+Namespace AppHost
+
+    ''' <summary>The task a log belongs to (012's ITaskInfo).</summary>
+    Public Interface ITaskIdentity
+        Inherits App.Core.ITaskInfo
+    End Interface
+
+    ''' <summary>The values of the run whose log is shown (012's IActivityLogEntry), with the destination account.</summary>
+    Public Interface ITaskNavigationState
+        Inherits App.Core.IActivityLogEntry
+        ReadOnly Property DestinationDomainUserName() As String
+    End Interface
+
+    ''' <summary>Navigation over a task's runs (012's IActivityLogNavigator), with the destination account and the
+    ''' parent node of the entry.</summary>
+    Public Interface IActivityLogController
+        Inherits App.Core.IActivityLogNavigator
+        ReadOnly Property DestinationDomainUserName() As String
+        Property ParentNode() As String
+    End Interface
+
+    ''' <summary>The log pages of a task (012's IActivityLogViewer).</summary>
+    Public Interface IActivityLogViewer
+        Inherits App.Core.IActivityLogViewer
+    End Interface
+
+    ''' <summary>What opens the activity viewer for a log entry and its pages (012's IActivityDialogLoader).</summary>
+    Public Interface IActivityLogNode
+        Sub LoadActivityLogViewerDialog(ByVal controller As IActivityLogController, ByVal viewer As IActivityLogViewer)
+    End Interface
+
+End Namespace
