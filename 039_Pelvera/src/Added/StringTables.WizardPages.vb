@@ -131,18 +131,4 @@ Namespace Pelvera.XPlica.UIManagement
         Public Const [GetXPlicaRunTaskName] As String = NameOf([GetXPlicaRunTaskName])
     End Class
 
-    ''' <summary>The task type names the wizard's pages compare the task's type (a string) with; each is named by its own
-    ''' identifier, as the start passes it on (placeholders).</summary>
-    Friend NotInheritable Class TaskType
-        Public Const [BulkLibraryImport] As String = NameOf([BulkLibraryImport])
-        Public Const [BulkUserExport] As String = NameOf([BulkUserExport])
-        Public Const [BulkWebExport] As String = NameOf([BulkWebExport])
-        Public Const [BulkWebImport] As String = NameOf([BulkWebImport])
-        Public Const [ExportWithTaskName] As String = NameOf([ExportWithTaskName])
-        Public Const [ExportWithoutTaskName] As String = NameOf([ExportWithoutTaskName])
-        Public Const [PeopleExport] As String = NameOf([PeopleExport])
-        Public Const [TaskItemBatchSubTask] As String = NameOf([TaskItemBatchSubTask])
-        Public Const [TaskItemDynamicBatchSubTask] As String = NameOf([TaskItemDynamicBatchSubTask])
-    End Class
-
 End Namespace

@@ -1278,6 +1278,8 @@ Friend NotInheritable Class ResourceText
     End Function
 End Class
 
+' The copy template dialog names this table under the application's namespace.
+Namespace Pelvera.Windows.Application
 Friend NotInheritable Class CoreConstants
     Public Shared Function [DefaultFolder]() As String
         Return NameOf([DefaultFolder])
@@ -1286,6 +1288,7 @@ Friend NotInheritable Class CoreConstants
         Return NameOf([FileExtension])
     End Function
 End Class
+End Namespace
 
 Friend NotInheritable Class CommonResources
     Public Shared Function [FileNameError]() As String
