@@ -125,10 +125,4 @@ End Namespace
 
 Namespace Pelvera.XPlica.UIManagement
 
-    ''' <summary>The constants table of the task wizard's and the activity viewer's pages.</summary>
-    Friend NotInheritable Class Constants
-        ''' <summary>The task runner's file name, which a schedule's action starts from the application folder.</summary>
-        Public Const [GetXPlicaRunTaskName] As String = NameOf([GetXPlicaRunTaskName])
-    End Class
-
 End Namespace

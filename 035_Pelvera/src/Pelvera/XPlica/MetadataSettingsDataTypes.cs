@@ -26,6 +26,11 @@ namespace Pelvera.XPlica
         /// <summary>
         /// The name given in the task (018's runner, TaskRunnerCore.23).</summary>
         SetManually,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        TakeNameFromList = TakeFromColumn,
+        TakeNameFromFile = 5,
+        definebyFilepathmapping = 6
     }
 
     /// <summary>
@@ -64,7 +69,13 @@ namespace Pelvera.XPlica
         AssignContent = FromSharePoint,
         SpecificContentType = FromSharePoint,
         ClearContent = DoNotImport,
-        AssignMetadata = MapToExisting
+        AssignMetadata = MapToExisting,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        ApplyNone = DoNotImport,
+        ApplyStaticValues = FromSharePoint,
+        ApplySourceValue = FromSource,
+        ApplyDefaultContentTypeOfList = SharePointColumn
     }
 
     /// <summary>
@@ -119,7 +130,13 @@ namespace Pelvera.XPlica
         AssignFromSource = SharePointColumn,
         AssignFromMetadataFile = ExternalColumn,
         SpecificDate = Specified,
-        ImportString = Specified
+        ImportString = Specified,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        TakeFromSingleColumn = ExternalColumn,
+        Source = SharePointColumn,
+        DoNotMigrate = NotApplicable,
+        TakeFromList = 5
     }
 
     /// <summary>
@@ -149,7 +166,13 @@ namespace Pelvera.XPlica
         // The names that 039's task wizard pages use.
         None = NotApplicable,
         SpecificUser = Specified,
-        LookupFromAD = Specified
+        LookupFromAD = Specified,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        TakeFromSingleColumn = ExternalColumn,
+        Source = SharePointColumn,
+        DoNotMigrate = NotApplicable,
+        TakeFromList = 5
     }
 
     /// <summary>
@@ -197,7 +220,13 @@ namespace Pelvera.XPlica
         DoNotImport,
         // The names that 039's task wizard pages use: a comment given in the task (SpecificComment) has no value here.
         SpecificComment,
-        AlwaysUseDefault = FromSource
+        AlwaysUseDefault = FromSource,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        None = DoNotImport,
+        Staticvalue = SpecificComment,
+        Destinationonly = 3,
+        Append = 4
     }
 
     // Type of the Alternate value - File/Folder Created/Modified by/date

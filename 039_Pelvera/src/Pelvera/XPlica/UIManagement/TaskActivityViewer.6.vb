@@ -30,7 +30,7 @@ Namespace Pelvera.XPlica.UIManagement
             Dim strBuilder As StringBuilder, errorCount As Long, warningCount As Long, warningCommand As String = ""
             Dim password As String = ResolveString("str016")
             Try
-                strBuilder = New StringBuilder(Pelvera.XPlica.UIManagement.FileInfoFetcher.GenerateConnectionString(ActivityLogPath & ResolveString("str001"), password))
+                strBuilder = New StringBuilder(Pelvera.XPlica.FileInfoFetcher.GenerateConnectionString(ActivityLogPath & ResolveString("str001"), password))
                 ActivitylogConnection = New OleDbConnection(strBuilder.ToString)
                 ActivitylogConnection.Open()
                 NoOfRows = 0
@@ -238,7 +238,7 @@ Namespace Pelvera.XPlica.UIManagement
             Try
                 ' Ignored and overwritten entries are read from the same log file through
                 ' different queries. The error log uses another file.
-                strBuilder = New StringBuilder(Pelvera.XPlica.UIManagement.FileInfoFetcher.GenerateConnectionString(ActivityLogPath & ResolveString("str011"), password))
+                strBuilder = New StringBuilder(Pelvera.XPlica.FileInfoFetcher.GenerateConnectionString(ActivityLogPath & ResolveString("str011"), password))
                 ActivitylogConnection = New OleDbConnection(strBuilder.ToString)
                 ActivitylogConnection.Open()
                 NoOfRows = 0
@@ -347,7 +347,7 @@ Namespace Pelvera.XPlica.UIManagement
             Dim strBuilder As StringBuilder
             Dim password As String = ResolveString("str016")
             Try
-                strBuilder = New StringBuilder(Pelvera.XPlica.UIManagement.FileInfoFetcher.GenerateConnectionString(ActivityLogPath & ResolveString("str011"), password))
+                strBuilder = New StringBuilder(Pelvera.XPlica.FileInfoFetcher.GenerateConnectionString(ActivityLogPath & ResolveString("str011"), password))
                 ActivitylogConnection = New OleDbConnection(strBuilder.ToString)
                 ActivitylogConnection.Open()
                 NoOfRows = 0

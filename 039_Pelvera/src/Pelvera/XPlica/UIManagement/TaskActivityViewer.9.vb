@@ -675,7 +675,7 @@ Namespace Pelvera.XPlica.UIManagement
         End Sub
 
         Private Sub GridView_LinkRow_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs)
-            IsLeftButtonUsed = (e.Button = Windows.Forms.MouseButtons.Left)
+            IsLeftButtonUsed = (e.Button = System.Windows.Forms.MouseButtons.Left)
         End Sub
 
         Private Sub GridView_Icon_ToolTip(sender As Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs)

@@ -30,7 +30,12 @@ namespace Pelvera.XPlica.Exporting.Model
             Content = 1,
             None = 2,
             // The names that 039's task wizard pages use.
-            Specify = None
+            Specify = None,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            RetainRootAndAllDescendants = All,
+            RetainRootOnly = None,
+            SetupIncludeDecendants = Specify
         }
     }
 }

@@ -18,7 +18,12 @@ namespace Pelvera.XPlica.Exporting.Model
             None=2,
             // The names that the bulk user information page uses.
             KeepSourceUserInformation = ImportAll,
-            SetToSystemAccount = ReplaceUserWithSystemAccount
+            SetToSystemAccount = ReplaceUserWithSystemAccount,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            Import = ImportAll,
+            Ignore = None,
+            Overwrite = 3
         }
     }
 }

@@ -20,6 +20,9 @@ namespace Pelvera.XPlica.Exporting.Model
         Document_Moved,
         Document_Approval_Changed,
         Document_Rendition_Created,
-        Last_Modified_Before
+        Last_Modified_Before,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        LastNumberOfDays = LastNDays
     }
 }

@@ -14,6 +14,11 @@ namespace Pelvera.XPlica.Exporting.Model
         ExportSelectedSharePointColumns = ExportSelected,
         ExportSelectedColumns = ExportSelected,
         SELECTED = ExportSelected,
-        ExcludeSharePointColumns = DoNotExportExcludedColumns
+        ExcludeSharePointColumns = DoNotExportExcludedColumns,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        None = DoNotExport,
+        AllColumnsAndContentType = ExportAllUserDefined,
+        ChoosenColumnsAndContentType = ExportSelected
     }
 }

@@ -15,6 +15,10 @@ namespace Pelvera.XPlica.Exporting.Model
         ExportSelectedSharePointViews = ExportSelected,
         SelectedViews = ExportSelected,
         SELECTED = ExportSelected,
-        ExcludeSharePointViews = DoNotExportExcluded
+        ExcludeSharePointViews = DoNotExportExcluded,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        None = DoNotExport,
+        SelectedViewAndContentType = ExportSelected
     }
 }

@@ -29,13 +29,22 @@ namespace Pelvera.XPlica.Exporting.Model
             Overwrite,
             CheckIn,
             // The names that 039's task wizard pages use.
-            OverWriteVerision = Overwrite
+            OverWriteVerision = Overwrite,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            Skiptheitem = LeaveAsIs,
+            Continueandpostafte = 3,
+            Stopthejob = 4
         }
 
         public enum DocumentStatusOptions
         {
             CheckOut,
-            CheckIn
+            CheckIn,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            AddAlwaysNotSame = 2,
+            AddAlwaysSameLib = 3
         }
 
         public enum DocumentVersioningOptions
@@ -45,7 +54,13 @@ namespace Pelvera.XPlica.Exporting.Model
             MajorCheckIn,
             MinorCheckIn,
             // The name that 039's document versioning page uses.
-            UseSourceVersioning = KeepSourceVersioningSystem
+            UseSourceVersioning = KeepSourceVersioningSystem,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            MajorVersionOnly = MajorCheckIn,
+            MajorandMinorVersion = MinorCheckIn,
+            LatestVersionOnly = 4,
+            DonotExportVersion = 5
         }
 
         public enum ExistingFileSettingsOptions
@@ -60,7 +75,14 @@ namespace Pelvera.XPlica.Exporting.Model
             Skip = DontOverwrite,
             CreateNewVersionNewFile = NewVersions,
             CreateWithNewFileName = PrependOrAppend,
-            Begin = PrependOrAppend
+            Begin = PrependOrAppend,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            CopybeforeName = PrependOrAppend,
+            AddAlways = 5,
+            AddOnlyIfNoneExists = 6,
+            CheckoutForUpdate = 7,
+            ReplaceAllFilesOnlyIfSourceNewerandSameType = 8
         }       
 
         public enum ExportVersionType
@@ -77,7 +99,11 @@ namespace Pelvera.XPlica.Exporting.Model
             RANGE = SpecificVersions,
             NRANGE = LastNVersions,
             NDAYRANGE = LastNDaysVersions,
-            LATEST = LatestVersion
+            LATEST = LatestVersion,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            FirstNversions = 6,
+            None = 7
         }
 
 

@@ -8,6 +8,10 @@ namespace Pelvera.XPlica.Exporting.Model
         // The names that 039's task wizard pages use.
         None = DoNotAddNewValues,
         AllowFillIn = AlwaysAddNewValues,
-        PreserveAllSettings = UseSharePointDefault
+        PreserveAllSettings = UseSharePointDefault,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        AppendDestination = 3,
+        AppendSource = 4
     }
 }

@@ -5,6 +5,9 @@ namespace Pelvera.XPlica.Exporting.Model
         CreateNew,
         Update,
         // The names that 039's task wizard pages use.
-        Create = CreateNew
+        Create = CreateNew,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        Import = CreateNew
     }
 }

@@ -34,7 +34,10 @@ namespace Pelvera.XPlica.Exporting.Model
             CreateNew = 3,
             // The names that 039's task wizard pages use.
             Overwrite_Change = Overwrite,
-            Begin = CreateNew
+            Begin = CreateNew,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            CopyafterName = 4
         }
 
         public ItemOptions()

@@ -7,6 +7,10 @@ namespace Pelvera.XPlica.Exporting.Model
         ImportSelected,
         IgnoreSelected,
         // The names that 039's task wizard pages use.
-        AllFields = ImportAll
+        AllFields = ImportAll,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        CreateAndPopulate = 4,
+        PopulateOnly = 5
     }
 }

@@ -20,7 +20,13 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that the bulk export version page uses.
             AllVersion = All,
             LastMajorVersion = LastMajor,
-            LastMajorMinorVersion = LastMajorAndMinor
+            LastMajorMinorVersion = LastMajorAndMinor,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            ExportAll = All,
+            ExportLatest = CurrentVersion,
+            ExportMajor = LastMajor,
+            ExportNone = 4
         }
     }
     
@@ -40,7 +46,12 @@ namespace Pelvera.XPlica.Exporting.Model
             WssOnly = 2,
             // The names that the bulk security page uses.
             ImportAll = All,
-            ImportAllExceptWssOnly = WssOnly
+            ImportAllExceptWssOnly = WssOnly,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            RetainSource = All,
+            OverrideSourceonly = 3,
+            OverrideSourcebydestination = 4
         }
     }
 
@@ -63,7 +74,12 @@ namespace Pelvera.XPlica.Exporting.Model
             IgnoreVersion = Ignore,
             OverWriteVersion = Overwrite,
             // The name that the export wizard's bulk import page uses.
-            Skip = Ignore
+            Skip = Ignore,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            SourceToDestination = Append,
+            Major = 3,
+            Minor = 4
         }
     }
 }

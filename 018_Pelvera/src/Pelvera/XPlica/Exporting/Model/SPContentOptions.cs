@@ -75,7 +75,12 @@ namespace Pelvera.XPlica.Exporting.Model
             None = 3,
             // The names that 039's task wizard pages use.
             SiteOnly = Site,
-            ListOnly = List
+            ListOnly = List,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            SiteWorkflow = Site,
+            ListWorkflow = List,
+            WorkflowHistory = 4
         }
 
         /// <summary>

@@ -49,7 +49,11 @@ namespace Pelvera.XPlica.Exporting.Model
             no = DoNotMigrate,
             // The names that 039's task wizard pages use.
             MigratePermission = Migrate,
-            DontMigratePermission = DoNotMigrate
+            DontMigratePermission = DoNotMigrate,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            SamePermission = Migrate,
+            DifferentPermission = 2
         }
 
         public enum updateObjectsOption

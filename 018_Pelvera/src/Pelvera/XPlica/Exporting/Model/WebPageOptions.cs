@@ -34,7 +34,10 @@ namespace Pelvera.XPlica.Exporting.Model
             DoNotMigrate = 1,
             // The names that 039's task wizard pages use.
             DoesMigrateMasterPages = Migrate,
-            DontMigrateMasterPages = DoNotMigrate
+            DontMigrateMasterPages = DoNotMigrate,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            None = 2
         }
 
         public enum HomePageOptions
@@ -43,7 +46,10 @@ namespace Pelvera.XPlica.Exporting.Model
             DestinationDefault = 1,
             // The names that 039's task wizard pages use.
             DoesMigrateHomePages = AssignFromSource,
-            DontMigrateHomePages = DestinationDefault
+            DontMigrateHomePages = DestinationDefault,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            None = 2
         }
 
         public enum ThemeOptions
@@ -52,7 +58,10 @@ namespace Pelvera.XPlica.Exporting.Model
             DoNotMigrate = 1,
             // The names that 039's task wizard pages use.
             DoesMigrateThemes = Migrate,
-            DontMigrateThemes = DoNotMigrate
+            DontMigrateThemes = DoNotMigrate,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            None = 2
         }
     }
         /// <summary>

@@ -118,7 +118,11 @@ namespace Pelvera.XPlica.Exporting.Model
 			Ignore,
 			// The names that the export wizard's web parts page uses.
 			IncludeAll = Include,
-			Exclude = Ignore
+			Exclude = Ignore,
+		    // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+		    // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+		    All = Include,
+		    None = Ignore
 		}
 
 		[XmlAttribute()]

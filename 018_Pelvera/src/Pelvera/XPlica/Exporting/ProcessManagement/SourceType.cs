@@ -4,6 +4,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     {
         SharePoint,
         LookupFile,
-        Specifc
+        Specifc,
+        // The names that 039's activity viewers use for a column that comes from the SharePoint source.
+        Field = SharePoint,
+        List = SharePoint,
+        SharePointSource = SharePoint
     }
 }
