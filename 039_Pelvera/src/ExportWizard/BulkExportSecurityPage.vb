@@ -3,7 +3,7 @@ Namespace ExportWizard
         Implements usynL.IWizardPage
 
         Private mTask As Pelvera.XPlica.Exporting.Model.TaskSettings
-        Private mBulkExportSecurity As Pelvera.XPlica.Exporting.Model.BulkExportSecurity
+        Private mBulkExportSecurity As Pelvera.XPlica.Exporting.Model.BulkExportSecurityOption
 
         Friend Sub New(ByVal viewName As String, ByVal Task As Pelvera.XPlica.Exporting.Model.TaskSettings)
             MyBase.New(viewName)

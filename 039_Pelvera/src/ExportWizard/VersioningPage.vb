@@ -6,7 +6,7 @@ Friend Class VersioningPage
     Inherits WizardPageBase
     Implements IWizardPage
 
-    Dim m_lookup As ExportingTasks.LookupServiceClient
+    Dim m_lookup As Pelvera.XPlica.Exporting.Model.LookupDataFile
     Private m_task As TaskSettings
 
     Friend Sub New(ByVal id As String, ByVal task As TaskSettings)

@@ -60,7 +60,13 @@ namespace Pelvera.XPlica.Exporting.Model
             MajorVersionOnly = MajorCheckIn,
             MajorandMinorVersion = MinorCheckIn,
             LatestVersionOnly = 4,
-            DonotExportVersion = 5
+            DonotExportVersion = 5,
+            // The names that the export wizard's versioning page uses: each document versioned (major check-in), versioned
+            // with check-in/out (minor check-in), no versioning (left as is), and its own value for modifying the existing version.
+            KeepVersion = MajorCheckIn,
+            MinorMajorVersion = MinorCheckIn,
+            NoVersion = LeaveAsIs,
+            ModifyExistingVersion = 6
         }
 
         public enum ExistingFileSettingsOptions

@@ -51,7 +51,12 @@ namespace Pelvera.XPlica.Exporting.Model
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             RetainSource = All,
             OverrideSourceonly = 3,
-            OverrideSourcebydestination = 4
+            OverrideSourcebydestination = 4,
+            // The names that the export wizard's bulk security page uses: security included (All) or not (None), and
+            // included with the additional entries its hidden box asks for (a value of its own).
+            Include = All,
+            Exclude = None,
+            IncludeAdditional = 5
         }
     }
 
