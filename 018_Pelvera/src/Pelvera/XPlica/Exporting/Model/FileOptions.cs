@@ -109,7 +109,12 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             FirstNversions = 6,
-            None = 7
+            None = 7,
+            // The names that the export wizard's version page uses for its current and latest version choices.
+            LastVersion = LatestVersion,
+            FirstVersion = LatestVersion,
+            NVersion = LastNVersions,
+            NDaysOld = LastNDaysVersions
         }
 
 

@@ -1,0 +1,30 @@
+Imports System.Windows.Forms
+
+Namespace usynL
+
+''' <summary>
+''' The page helpers under the (hashed) names that part 039's export wizard pages and part 022's schedule task pages call:
+''' the banner title and description, the error shown beside a control (FormView.ShowErrorMessage) and clearing
+''' it (FormView.ClearError).
+''' </summary>
+Partial Public Class FormView
+
+    Public Sub __n7fc9f99984959c3a45b80cfe(ByVal title As String)
+        Me.Title = title
+    End Sub
+
+    Public Sub BYMBGZ(ByVal description As String)
+        Me.Description = description
+    End Sub
+
+    Protected Sub __n74a2824bde629e3a1bc280b5(ByVal targetControl As Control, ByVal message As String, Optional ByVal caption As String = "", Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Exclamation)
+        ShowErrorMessage(targetControl, message, caption, buttons, icon)
+    End Sub
+
+    Protected Sub or5bxZ()
+        ClearError()
+    End Sub
+
+End Class
+
+End Namespace

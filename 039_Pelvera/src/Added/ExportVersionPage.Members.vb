@@ -1,0 +1,50 @@
+' The version label value that the export wizard's version page reads its version range into (declared nowhere under
+' this name): a label read as a version by the engine's VersionHelper (018), compared by number, written back as
+' its version text.
+Namespace __n9571a7e38acef1757c493517
+
+    Public NotInheritable Class ZhUaAZ
+
+        Private ReadOnly _version As Version
+
+        Private Sub New(ByVal version As Version)
+            _version = version
+        End Sub
+
+        ''' <summary>The version of a label ("1", "2.5", …); a label that is no version reads as 0.0.0.0.</summary>
+        Public Shared Function __n22fe675f5c16046c8ba132da(ByVal label As String) As ZhUaAZ
+            Return New ZhUaAZ(Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.VersionHelper.GetVersion(label))
+        End Function
+
+        Public Shared Operator =(ByVal left As ZhUaAZ, ByVal right As ZhUaAZ) As Boolean
+            Return left._version = right._version
+        End Operator
+
+        Public Shared Operator <>(ByVal left As ZhUaAZ, ByVal right As ZhUaAZ) As Boolean
+            Return Not left = right
+        End Operator
+
+        Public Shared Operator >(ByVal left As ZhUaAZ, ByVal right As ZhUaAZ) As Boolean
+            Return left._version > right._version
+        End Operator
+
+        Public Shared Operator <(ByVal left As ZhUaAZ, ByVal right As ZhUaAZ) As Boolean
+            Return left._version < right._version
+        End Operator
+
+        Public Overrides Function Equals(ByVal obj As Object) As Boolean
+            Dim other As ZhUaAZ = TryCast(obj, ZhUaAZ)
+            Return other IsNot Nothing AndAlso other._version = _version
+        End Function
+
+        Public Overrides Function GetHashCode() As Integer
+            Return _version.GetHashCode()
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return _version.ToString()
+        End Function
+
+    End Class
+
+End Namespace
