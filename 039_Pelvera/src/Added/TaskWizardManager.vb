@@ -4,9 +4,9 @@
 ' and set TaskName and the webs it connected to.
 Imports Pelvera.Windows.Application.Logging
 
-Namespace Pelvera.XPlica.UIManagement.Wizards
+Namespace Pelvera.XPlica.UIManagement
 
-    Public Class TaskWizardManager
+    Partial Public Class TaskWizardManager
 
         Public Property ApplicationPath() As String = String.Empty
         Public Property TaskName() As String = String.Empty
@@ -18,29 +18,6 @@ Namespace Pelvera.XPlica.UIManagement.Wizards
         ''' <summary>The source web the wizard connected to ("Default" task type only).</summary>
         Public Property SourceWeb() As Pelvera.SharePoint.Remoting.ISharePointSite
         Public Property TemplateMgr() As DMS.ITemplateManager
-
-        ''' <summary>Opens the task wizard for this task; failures are logged and give DialogResult.None.</summary>
-        Public Function ShowWizard() As System.Windows.Forms.DialogResult
-            Dim dialogResult As System.Windows.Forms.DialogResult = Nothing
-            Dim wizard As New LibraryTaskWizard
-            Try
-                wizard.WizardBaseObject = Me
-                dialogResult = wizard.ShowDialog()
-            Catch ex As Exception
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(TaskWizardManager), NameOf(ShowWizard), ex.ToString)
-            Finally
-                wizard.Dispose()
-            End Try
-            Return dialogResult
-        End Function
-
-        ''' <summary>The IsNewTask flag of the manager behind a wizard form; False for any other form.</summary>
-        Public Shared Function GetWizardObjectIsNewValue(ByVal formObject As System.Windows.Forms.Form) As Boolean
-            If TypeOf formObject Is LibraryTaskWizard Then
-                Return CType(formObject, LibraryTaskWizard).WizardBaseObject.IsNewTask
-            End If
-            Return False
-        End Function
 
         ''' <summary>Writes a sample file that a page carries (a stream) to the temporary folder and opens it.</summary>
         Public Shared Sub ShowFileStream(ByVal fileName As String, ByVal stream As System.IO.Stream)
