@@ -25,18 +25,18 @@ Public Class UserCollectRequest
         _collectedUsers.Add(memberResult.UserName)
     End Sub
 
-    Public ReadOnly Property Name() As String Implements IRequest.Name
+    Public ReadOnly Property Name() As String Implements IMemberCollectRequest.Name
         Get
         End Get
     End Property
 
-    Public ReadOnly Property Type() As SoapRequestManager.DefinitionType Implements IRequest.Type
+    Public ReadOnly Property Type() As SoapRequestManager.DefinitionType Implements IMemberCollectRequest.Type
         Get
             Return _defType
         End Get
     End Property
 
-    Public ReadOnly Property Family() As SPVersionFamily Implements IRequest.Family
+    Public ReadOnly Property Family() As SPVersionFamily Implements IMemberCollectRequest.Family
         Get
             Return _family
         End Get
