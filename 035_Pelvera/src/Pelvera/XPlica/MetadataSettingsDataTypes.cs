@@ -26,6 +26,11 @@ namespace Pelvera.XPlica
         /// <summary>
         /// The name given in the task (018's runner, TaskRunnerCore.23).</summary>
         SetManually,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        TakeNameFromList = TakeFromColumn,
+        TakeNameFromFile = 5,
+        definebyFilepathmapping = 6
     }
 
     /// <summary>
@@ -57,6 +62,20 @@ namespace Pelvera.XPlica
         /// Content type is taken from a column of the external metadata source (ListDetailsCache in 018).
         /// </summary>
         ExternalColumn,
+        // The names that 039's task wizard pages use; the content type page reads the option list's index + 1 as the value
+        // (AssignContent, ClearContent, AssignMetadata = 1, 2, 3).
+        NoChange = FromSource,
+        AlwaysUseDefault = FromSource,
+        AssignContent = FromSharePoint,
+        SpecificContentType = FromSharePoint,
+        ClearContent = DoNotImport,
+        AssignMetadata = MapToExisting,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        ApplyNone = DoNotImport,
+        ApplyStaticValues = FromSharePoint,
+        ApplySourceValue = FromSource,
+        ApplyDefaultContentTypeOfList = SharePointColumn
     }
 
     /// <summary>
@@ -105,6 +124,19 @@ namespace Pelvera.XPlica
         /// <summary>
         /// A date given in the task (018's runner, TaskRunnerCore.35 and .36).</summary>
         Specified,
+        // The names that 039's task wizard pages use.
+        None = NotApplicable,
+        NotAssigned = NotApplicable,
+        AssignFromSource = SharePointColumn,
+        AssignFromMetadataFile = ExternalColumn,
+        SpecificDate = Specified,
+        ImportString = Specified,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        TakeFromSingleColumn = ExternalColumn,
+        Source = SharePointColumn,
+        DoNotMigrate = NotApplicable,
+        TakeFromList = 5
     }
 
     /// <summary>
@@ -131,6 +163,16 @@ namespace Pelvera.XPlica
         /// <summary>
         /// A user given in the task (018's runner, TaskRunnerCore.36 and .37).</summary>
         Specified,
+        // The names that 039's task wizard pages use.
+        None = NotApplicable,
+        SpecificUser = Specified,
+        LookupFromAD = Specified,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        TakeFromSingleColumn = ExternalColumn,
+        Source = SharePointColumn,
+        DoNotMigrate = NotApplicable,
+        TakeFromList = 5
     }
 
     /// <summary>
@@ -175,7 +217,16 @@ namespace Pelvera.XPlica
         /// <summary>
         /// Common Check In Comments will not applied on imported items
         /// </summary>
-        DoNotImport
+        DoNotImport,
+        // The names that 039's task wizard pages use: a comment given in the task (SpecificComment) has no value here.
+        SpecificComment,
+        AlwaysUseDefault = FromSource,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        None = DoNotImport,
+        Staticvalue = SpecificComment,
+        Destinationonly = 3,
+        Append = 4
     }
 
     // Type of the Alternate value - File/Folder Created/Modified by/date

@@ -8,8 +8,9 @@ Namespace Pelvera.Windows.Application.UI
         AngleParenthesis
         SquareBrackets
         FlowerBraces
-        ' The other versions' names of the braces style (015's wizard pages, 039's item options).
-        DoubleBrace = FlowerBraces
+        ' The styles that 039's task wizard pages ask for: a field in double braces or between exclamation marks.
+        DoubleBrace
+        Exclamation
     End Enum
 
     Public Enum ProcessStartThreadUsage
@@ -37,6 +38,8 @@ Namespace Pelvera.Windows.Application.UI
         AllThreads
         ' 027's ShareSelectionForm scans the shares on one.
         SingleThreadUsage
+        ' 039's item options page: a new thread, like every value but ReuseExistingThreadAlways.
+        UseSeparateThread = CreateNewThreadEverytime
     End Enum
 
 End Namespace

@@ -5,6 +5,20 @@ namespace Pelvera.XPlica.Exporting.Model
         DoNotExport,
         ExportAllUserDefined,
         ExportSelected,
-        DoNotExportExcludedColumns
+        DoNotExportExcludedColumns,
+        // The names that 039's task wizard pages use.
+        _False = DoNotExport,
+        NO = DoNotExport,
+        ExportAllSharePointColumns = ExportAllUserDefined,
+        ExportAllExceptSystemColumns = ExportAllUserDefined,
+        ExportSelectedSharePointColumns = ExportSelected,
+        ExportSelectedColumns = ExportSelected,
+        SELECTED = ExportSelected,
+        ExcludeSharePointColumns = DoNotExportExcludedColumns,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        None = DoNotExport,
+        AllColumnsAndContentType = ExportAllUserDefined,
+        ChoosenColumnsAndContentType = ExportSelected
     }
 }

@@ -27,13 +27,24 @@ namespace Pelvera.XPlica.Exporting.Model
         {
             LeaveAsIs,
             Overwrite,
-            CheckIn
+            CheckIn,
+            // The names that 039's task wizard pages use.
+            OverWriteVerision = Overwrite,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            Skiptheitem = LeaveAsIs,
+            Continueandpostafte = 3,
+            Stopthejob = 4
         }
 
         public enum DocumentStatusOptions
         {
             CheckOut,
-            CheckIn
+            CheckIn,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            AddAlwaysNotSame = 2,
+            AddAlwaysSameLib = 3
         }
 
         public enum DocumentVersioningOptions
@@ -43,7 +54,19 @@ namespace Pelvera.XPlica.Exporting.Model
             MajorCheckIn,
             MinorCheckIn,
             // The name that 039's document versioning page uses.
-            UseSourceVersioning = KeepSourceVersioningSystem
+            UseSourceVersioning = KeepSourceVersioningSystem,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            MajorVersionOnly = MajorCheckIn,
+            MajorandMinorVersion = MinorCheckIn,
+            LatestVersionOnly = 4,
+            DonotExportVersion = 5,
+            // The names that the export wizard's versioning page uses: each document versioned (major check-in), versioned
+            // with check-in/out (minor check-in), no versioning (left as is), and its own value for modifying the existing version.
+            KeepVersion = MajorCheckIn,
+            MinorMajorVersion = MinorCheckIn,
+            NoVersion = LeaveAsIs,
+            ModifyExistingVersion = 6
         }
 
         public enum ExistingFileSettingsOptions
@@ -52,7 +75,20 @@ namespace Pelvera.XPlica.Exporting.Model
             Overwrite,
             CreateNewVersion,
             NewVersions,
-            PrependOrAppend
+            PrependOrAppend,
+            // The names that 039's task wizard pages use.
+            DonotOverWrite = DontOverwrite,
+            Skip = DontOverwrite,
+            CreateNewVersionNewFile = NewVersions,
+            CreateWithNewFileName = PrependOrAppend,
+            Begin = PrependOrAppend,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            CopybeforeName = PrependOrAppend,
+            AddAlways = 5,
+            AddOnlyIfNoneExists = 6,
+            CheckoutForUpdate = 7,
+            ReplaceAllFilesOnlyIfSourceNewerandSameType = 8
         }       
 
         public enum ExportVersionType
@@ -69,7 +105,16 @@ namespace Pelvera.XPlica.Exporting.Model
             RANGE = SpecificVersions,
             NRANGE = LastNVersions,
             NDAYRANGE = LastNDaysVersions,
-            LATEST = LatestVersion
+            LATEST = LatestVersion,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            FirstNversions = 6,
+            None = 7,
+            // The names that the export wizard's version page uses for its current and latest version choices.
+            LastVersion = LatestVersion,
+            FirstVersion = LatestVersion,
+            NVersion = LastNVersions,
+            NDaysOld = LastNDaysVersions
         }
 
 

@@ -5,6 +5,12 @@ namespace Pelvera.XPlica.Exporting.Model
         DoNotImport,
         ImportAll,
         ImportSelected,
-        IgnoreSelected
+        IgnoreSelected,
+        // The names that 039's task wizard pages use.
+        AllFields = ImportAll,
+        // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+        // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+        CreateAndPopulate = 4,
+        PopulateOnly = 5
     }
 }

@@ -46,7 +46,14 @@ namespace Pelvera.XPlica.Exporting.Model
             DoNotMigrate = 1,
             // The names that 039's permissions page uses.
             yes = Migrate,
-            no = DoNotMigrate
+            no = DoNotMigrate,
+            // The names that 039's task wizard pages use.
+            MigratePermission = Migrate,
+            DontMigratePermission = DoNotMigrate,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            SamePermission = Migrate,
+            DifferentPermission = 2
         }
 
         public enum updateObjectsOption
@@ -56,7 +63,9 @@ namespace Pelvera.XPlica.Exporting.Model
             Overwrite = 2,
             doNotUpdateIfAvailable = Ignore,
             updateIfAvailable = Update,
-            OverWriteIfAvailable = Overwrite
+            OverWriteIfAvailable = Overwrite,
+            // The names that 039's task wizard pages use.
+            AlwasyUpdate = Update
         }
 
         public enum ListInheritanceOption
@@ -77,7 +86,12 @@ namespace Pelvera.XPlica.Exporting.Model
             Site = 0,
             List = 1,
             Both = 2,
-            None = 3
+            None = 3,
+            // The names that 039's task wizard pages use.
+            SiteOption = Site,
+            ListOption = List,
+            SiteAndListOption = Both,
+            NoOption = None
         }
     }
 }

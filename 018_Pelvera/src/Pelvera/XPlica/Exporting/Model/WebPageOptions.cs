@@ -31,19 +31,37 @@ namespace Pelvera.XPlica.Exporting.Model
         public enum MasterPageOptions
         {
             Migrate = 0,
-            DoNotMigrate = 1
+            DoNotMigrate = 1,
+            // The names that 039's task wizard pages use.
+            DoesMigrateMasterPages = Migrate,
+            DontMigrateMasterPages = DoNotMigrate,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            None = 2
         }
 
         public enum HomePageOptions
         {
             AssignFromSource = 0,
-            DestinationDefault = 1
+            DestinationDefault = 1,
+            // The names that 039's task wizard pages use.
+            DoesMigrateHomePages = AssignFromSource,
+            DontMigrateHomePages = DestinationDefault,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            None = 2
         }
 
         public enum ThemeOptions
         {
             Migrate = 0,
-            DoNotMigrate = 1
+            DoNotMigrate = 1,
+            // The names that 039's task wizard pages use.
+            DoesMigrateThemes = Migrate,
+            DontMigrateThemes = DoNotMigrate,
+            // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
+            // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
+            None = 2
         }
     }
         /// <summary>
