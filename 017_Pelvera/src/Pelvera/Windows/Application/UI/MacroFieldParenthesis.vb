@@ -8,6 +8,8 @@ Namespace Pelvera.Windows.Application.UI
         AngleParenthesis
         SquareBrackets
         FlowerBraces
+        ' The other versions' names of the braces style (015's wizard pages, 039's item options).
+        DoubleBrace = FlowerBraces
     End Enum
 
     Public Enum ProcessStartThreadUsage
@@ -15,9 +17,23 @@ Namespace Pelvera.Windows.Application.UI
         ReuseExistingThreadAlways
         ' 022's DataFileViewerDialog names this one: like every value but ReuseExistingThreadAlways, a new thread.
         Asynchronous
+        ' The names that 039's dialogs use: UseExisting is ReuseExistingThreadAlways, the others a new thread.
+        UseExisting = ReuseExistingThreadAlways
+        BackgroundThread
+        ExternalThreadRequired
+        MainThread
+        Separate
+        Custom
+        WindowsAPICodePack
+        ' 022's data viewer dialog names the thread pool (ReuseExistingThreadAlways) a thread queue.
+        usethreadqueue = ReuseExistingThreadAlways
         ' 027's ActivityLogDialog names this one for its load and save, its SelectFailedItemsDialog the next.
         UIThread
         FilteringOfImportTasks
+        ' 027's AccountPickerForm reads a domain's accounts on a thread of its own.
+        AllThreads
+        ' 027's ShareSelectionForm scans the shares on one.
+        SingleThreadUsage
     End Enum
 
 End Namespace

@@ -1,0 +1,21 @@
+// SearchQueryBuilder (another version) builds and reads RuleInfo/SubRuleInfo under the names RuleEntry/UserFieldSubRule
+// (aliases in the csproj) and reads their fields under hashed names: these are those names for the same fields.
+namespace Pelvera.SharePoint.Core
+{
+    public partial class RuleInfo
+    {
+        internal string xa => DisplayRule;
+        internal string vTVfa => InternalRule;
+        internal SubRuleInfo xf { get => SubRule; set => SubRule = value; }
+    }
+
+    public partial class SubRuleInfo
+    {
+        internal string xg => DisplayName;
+        internal string V5SPPZ => InternalName;
+        internal string xh => RuleOperator;
+        internal string wcGBFZ => Value;
+        internal string xi => Type;
+        internal string xj => Relation;
+    }
+}
