@@ -1,0 +1,10 @@
+' The importer UI (part 027) and the exporter read a web's URL under the other version's hashed member name:
+' the same meaning as SPWeb.Url.
+Namespace Pelvera.SharePoint.Remoting
+
+    Partial Public Class SPWeb
+        Public Function __n35486bd99d56c30be7b46863() As String
+            Return Url
+        End Function
+    End Class
+End Namespace
