@@ -496,18 +496,6 @@ Namespace Pelvera.XPlica.UIManagement.Dialogs
 
 End Namespace
 
-Namespace Pelvera.DMS
-
-    ''' <summary>
-    ''' Opens the mapping-template manager on a configuration type and set. The wizard's launcher hands it in
-    ''' (TaskWizardManager.TemplateMgr); IncrementalUpdateSettings keeps one.
-    ''' </summary>
-    Public Interface ITemplateManager
-        Sub Launch(ByVal configType As Integer, ByVal setType As Integer, Optional ByVal templateName As String = "")
-    End Interface
-
-End Namespace
-
 Namespace Pelvera.XPlica.UIManagement
 
     Friend NotInheritable Class ResString

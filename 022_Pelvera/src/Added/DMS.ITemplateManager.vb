@@ -1,0 +1,13 @@
+' Written from its callers (022's Wizards/TaskWizardManager, 039's IncrementalUpdateSettings and its own
+' TaskWizardManager): in 022, the lowest project both see.
+Namespace Pelvera.DMS
+
+    ''' <summary>
+    ''' Opens the mapping-template manager on a configuration type and set. The wizard's launcher hands it in
+    ''' (TaskWizardManager.TemplateMgr); IncrementalUpdateSettings keeps one.
+    ''' </summary>
+    Public Interface ITemplateManager
+        Sub Launch(ByVal configType As Integer, ByVal setType As Integer, Optional ByVal templateName As String = "")
+    End Interface
+
+End Namespace
