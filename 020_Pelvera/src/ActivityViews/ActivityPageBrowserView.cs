@@ -8,7 +8,7 @@ namespace ActivityViews
 	/// <summary>
 	/// Wizard page that hosts a WebBrowser filling the page.
 	/// </summary>
-	public class ActivityPageBrowserView : System.Windows.Forms.UserControl, IWizardPage
+	public partial class ActivityPageBrowserView : System.Windows.Forms.UserControl, IWizardPage
 	{
 		private System.ComponentModel.IContainer components;
 		private System.Windows.Forms.WebBrowser webBrowser;

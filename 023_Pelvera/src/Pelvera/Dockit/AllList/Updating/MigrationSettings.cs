@@ -24,6 +24,12 @@ namespace Pelvera.DocKIT.AllList.Updating
                 public static string ListSettingsFile => nameof(ListSettingsFile);
                 public static string Result => nameof(Result);
                 public static string Task => nameof(Task);
+                // The results viewer (022's UpdateTaskActivityViewer) reads the run's logs under these names: the
+                // details and error logs are the ones the runner writes.
+                public static string ListActivityDetailsFile => BatchUpdatingLog;
+                public static string UpdateActivityErrorsFile => FromClientIDBatchUpdatingErrorLog;
+                public static string UpdateActivityErrorsLogFile => nameof(UpdateActivityErrorsLogFile);
+                public static string TaskOptionsFileName => nameof(TaskOptionsFileName);
             }
         }
 
