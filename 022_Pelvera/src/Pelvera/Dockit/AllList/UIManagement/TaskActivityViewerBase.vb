@@ -1,8 +1,7 @@
 ' The base of the task result viewers (missing from the first commit), written from its callers: this part's
 ' UpdateTaskActivityViewer and 027's TaskActivityViewer derive from it (Pelvera.DMS.Controls), and 039's
 ' ActivityLogViewerDialog is the host that hands in its progress updater and asks a viewer to initialize, load
-' and save its pages. Out of the build with UpdateTaskActivityViewer (see App.vbproj); its place is 020, which
-' all three parts see, once a viewer comes in.
+' and save its pages.
 Imports Pelvera.Windows.Application.UI
 
 Namespace Pelvera.DMS.Controls

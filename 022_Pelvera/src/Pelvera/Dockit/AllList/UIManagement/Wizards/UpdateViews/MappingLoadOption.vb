@@ -97,7 +97,7 @@ Public Class MappingLoadOption
         End Get
     End Property
 
-    Public Property TaskType() As String Implements Pelvera.Windows.Application.UI.IWizardViewTransition.TaskType
+    Public Property TaskType() As String
         Get
             Return _taskType
         End Get

@@ -17,7 +17,7 @@ Public Class MappingTemplates
 
 
     Private _taskSettings As TaskSettings
-    Private _metadata As MetadataSettings
+    Private _metadata As Pelvera.DMS.Controls.MetadataSettings
     Private _folderOptions As FolderOptions
     Private _externalTable As DataTable
     Private _taskType As String

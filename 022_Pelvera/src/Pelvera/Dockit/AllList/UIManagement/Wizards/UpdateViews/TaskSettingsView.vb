@@ -79,7 +79,7 @@ Public Class TaskSettingsView
     End Property
 #End Region
 
-    Public Sub UpdateView() Implements IWizardViewTransition.UpdateView
+    Public Sub UpdateView()
         'EDT#195
         DeserializeActiveGroups()
         ' This runs on the first load only. Later calls, such as returning to this page, keep the
@@ -199,7 +199,7 @@ Public Class TaskSettingsView
         End If
     End Sub
 
-    Public Function DoesPageContainValidData() As Boolean Implements IWizardViewTransition.DoesPageContainValidData
+    Public Function DoesPageContainValidData() As Boolean
         Dim iReturn = False
         Dim taskManager As New TaskManagerBase
         Dim strCaption = ad.gn
@@ -318,7 +318,7 @@ Public Class TaskSettingsView
 
     End Function
 
-    Public Sub Update() Implements IWizardViewTransition.Update
+    Public Sub Update()
         _taskSettings.TaskName = txtExportTaskName.Text.Trim()
         _taskSettings.Description = txtDescription.Text.Trim()
         _taskSettings.IsRunRequires = optRunNow.Checked
