@@ -92,7 +92,7 @@ Partial Public Class SsoDashboardForm
 
 
     Private Sub CloseSoapConnection()
-        If WebSsoProxyFactory Is Nothing Then
+        If WebSsoProxyFactory IsNot Nothing Then
             Try
                 If WebSsoProxyFactory.State <> CommunicationState.Closed AndAlso _
                     WebSsoProxyFactory.State <> CommunicationState.Closing Then
