@@ -19,6 +19,9 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.Navigators
         Dim _taskSettings As TaskSettings
         Dim _credential As System.Net.ICredentials
         Dim _hasWebServices As Boolean
+        Dim _sourceWeb As DocKitWeb
+        Dim _destinationWeb As DocKitWeb
+        Dim _connectedList As DocKitList
 
         ''' <summary>
         ''' The same settings object is handed to every page built by CreateFormView, so the
