@@ -159,7 +159,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.Navigators
                 Case ViewController.ActionView
 
                 Case ViewController.UpdateColumnMapping
-                    formView = New ColumnMapping(viewName, _taskSettings)
+                    formView = New Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews.ColumnMapping(viewName, _taskSettings)
 
                 Case ViewController.SaveLoadMapping
                 Case ViewController.MappingLoadOption
