@@ -17,12 +17,3 @@ Namespace Pelvera.XPlica.UIManagement.Dialogs
     End Class
 
 End Namespace
-
-Namespace Pelvera.SharePoint.Remoting.RequestManagement
-
-    ''' <summary>A failure of a SharePoint request that the dialogs log on their own, before other application errors.</summary>
-    Public Class RequestManagerException
-        Inherits ApplicationException
-    End Class
-
-End Namespace
