@@ -103,7 +103,7 @@ Public Class AccountPickerForm
 
 
     Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
-        Dim fm As New SharePointConnection.CredentialManagerForm()
+        Dim fm As New ManageProfilesDialog()
         fm.ShowDialog(Me)
         LoadProfileList()
 
