@@ -43,26 +43,3 @@ Namespace AppEnvironmentHost
     End Class
 
 End Namespace
-
-Namespace Pelvera.Windows.Management
-
-    Public Enum StoredCredentialType
-        Generic
-        Enterprise
-    End Enum
-
-    ''' <summary>A credential kept in the credential store by its name: the profiles' store.</summary>
-    Public NotInheritable Class StoredCredential
-        Private Sub New()
-        End Sub
-
-        Public Shared Function Exists(ByVal name As String, ByVal type As StoredCredentialType) As Boolean
-            Return Pelvera.DMS.ProfileManagerBase.IsProfileExists(name)
-        End Function
-
-        Public Shared Function Delete(ByVal name As String, ByVal type As StoredCredentialType) As Boolean
-            Return Pelvera.DMS.ProfileManagerBase.RemoveProfile(name)
-        End Function
-    End Class
-
-End Namespace
