@@ -389,7 +389,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ShowEditDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewTaskToolStripMenuItem.Click, EditTaskToolStripMenuItem.Click
+    Private Sub ShowEditDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewTaskToolStripMenuItem.Click, EditTaskToolStripMenuItem.Click, MainToolStripButton_CopyTask.Click, exportButton.Click
         Dim frmEdit As New EditForm
         ' The list reloads only on OK, so Cancel leaves the grid as it was.
         If frmEdit.ShowDialog(Me) = DialogResult.OK Then
