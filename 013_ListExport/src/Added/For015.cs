@@ -40,3 +40,12 @@ namespace Pelvera.SPListX.Exporting.Model
         }
     }
 }
+
+namespace Pelvera.SPListX.Exporting.Model
+{
+    public partial class SiteDetails
+    {
+        /// <summary>Whether the online site is reached through the browser's active sign-in (015's site page sets it).</summary>
+        public bool UseIEWebAuth { get; set; }
+    }
+}

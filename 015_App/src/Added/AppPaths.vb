@@ -31,6 +31,26 @@ Namespace AppEnvironment
             Return "G"
         End Function
 
+        ''' <summary>Splits "domain\user" or "user@domain" into the user and the domain.</summary>
+        Public Shared Function GetUserDomain(ByVal profileName As String, ByRef userName As String, ByRef domainName As String) As Boolean
+            Return Global.Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(profileName, userName, domainName)
+        End Function
+
+        ''' <summary>The folder the favorites are kept in (where the favorites form saves them), with a trailing separator.</summary>
+        Public Shared Function GetWorkingDirectory() As String
+            Return ConfigHelpers.AppDataPaths.GetLocalStoragePath()
+        End Function
+
+        ''' <summary>The name of the program's remote session pipe (the product's short name and the user's, as 006's session names it).</summary>
+        Public Shared Function GetPipeName() As String
+            Return Pelvera.Windows.Application.Usage.Product.ShortName & Environment.UserName
+        End Function
+
+        ''' <summary>The address of the program's online documentation: the first commit names none, so it is empty.</summary>
+        Public Shared Function GetToolUpdateUrl() As String
+            Return String.Empty
+        End Function
+
     End Class
 
 End Namespace

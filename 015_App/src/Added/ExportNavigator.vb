@@ -7,6 +7,8 @@ Namespace ActivityReports
     ''' <summary>The wizard navigator whose pages all edit one task's settings.</summary>
     Public Interface ExportNavigator
         Property TaskSettings As TaskSettings
+        ''' <summary>The connected source web (the site page hands it on when it saves).</summary>
+        Property Web As SiteWebContext
     End Interface
 
 End Namespace

@@ -20,7 +20,7 @@ namespace Pelvera.SPListX.Exporting.Model
 
     [XmlTypeAttribute("SiteDetails", Namespace = "http://schemas.pelvera.com/SPListX/sitedetails/")]
 
-    public class SiteDetails
+    public partial class SiteDetails
 
     {
 

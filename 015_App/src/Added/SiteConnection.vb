@@ -1,0 +1,195 @@
+' The list exporter's site page (App.Export.Forms.SiteConnectionPage) connects through these, written from that page:
+' the site connector CredentialResolver (credential, time-out, authentication mode, provider, owner window) makes the
+' connected web (SiteWebContext, the navigators' SourceSiteContext) over 032's HttpRequestManager; the page runs the
+' check behind the status dialog (StatusUpdater: 017's status dialog controller under the names the page calls).
+Imports System.Net
+Imports System.Windows.Forms
+Imports Pelvera.SharePoint.Remoting
+Imports Pelvera.SharePoint.Remoting.RequestManagement
+
+Namespace usynL
+
+    ''' <summary>Runs the page's work behind the status dialog (ProcessStopAction) and shows its progress.</summary>
+    Public Class StatusUpdater
+        Inherits ProcessStatusReporter
+
+        Public Event ProcessStopAction(ByVal sender As Object, ByVal e As ActionEventArgs)
+
+        Public Sub New(ByVal supportsCancel As Boolean)
+            MyBase.New(supportsCancel)
+        End Sub
+
+        ''' <summary>Shows the status dialog over the owner and raises ProcessStopAction on its worker.</summary>
+        Public Sub StartProcess(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Public Sub SetMarqueeProgress(ByVal marquee As Boolean)
+            ProgressMarquee = marquee
+        End Sub
+
+        Public Sub ResetProgress(ByVal visible As Boolean)
+            ProgressVisible = visible
+        End Sub
+
+        Public Sub SetMessage(ByVal statusText As String)
+            UpdateStatus(statusText)
+        End Sub
+
+        Private Sub OnStatusProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent ProcessStopAction(sender, New ActionEventArgs(e.Key))
+        End Sub
+
+    End Class
+
+End Namespace
+
+''' <summary>The connected source web: its address and the request manager that reaches it.</summary>
+Public Class SiteWebContext
+    Implements IDisposable
+
+    Private ReadOnly webUrl As String
+    Private manager As HttpRequestManager
+
+    Public Sub New(ByVal url As String, ByVal requestManager As HttpRequestManager)
+        webUrl = url
+        manager = requestManager
+    End Sub
+
+    Public Function GetURL() As String
+        Return webUrl
+    End Function
+
+    Public ReadOnly Property RequestManager As HttpRequestManager
+        Get
+            Return manager
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        manager = Nothing
+    End Sub
+
+End Class
+
+''' <summary>Connects to a SharePoint web with a credential, authentication mode and provider.</summary>
+Public Class CredentialResolver
+
+    Private ReadOnly credential As ICredentials
+    Private ReadOnly timeout As Integer
+    Private ReadOnly authenticationMode As SPAuthenticationMode
+    Private ReadOnly provider As StsProvider
+    Private ReadOnly owner As Form
+
+    Public Sub New(ByVal credential As ICredentials, ByVal timeout As Integer, ByVal authenticationMode As SPAuthenticationMode, ByVal provider As StsProvider, ByVal owner As Form)
+        Me.credential = credential
+        Me.timeout = timeout
+        Me.authenticationMode = authenticationMode
+        Me.provider = provider
+        Me.owner = owner
+    End Sub
+
+    ''' <summary>
+    ''' The web at the address, reached through a new request manager (whose construction checks the request parity:
+    ''' the 015 files name no parity value, so the empty one goes in and a refusal reaches the page as its error).
+    ''' </summary>
+    Public Function CreateSharePointWeb(ByVal url As String, ByVal requestParity As String, ByVal updater As usynL.StatusUpdater) As SiteWebContext
+        updater.SetMessage(url)
+        Dim manager As New HttpRequestManager(credential, requestParity, authenticationMode, provider, owner)
+        Return New SiteWebContext(url, manager)
+    End Function
+
+End Class
+
+Namespace SiteAccess
+
+    ''' <summary>The stored logon profiles under the names the site page calls (016's ProfileManagerBase).</summary>
+    Public Class CredentialHelper
+        Inherits Global.Pelvera.DMS.ProfileManagerBase
+
+        Public Shared Function IsUserExists(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function GetUserProfileCredentials(ByVal profileName As String) As ICredentials
+            Return GetNetworkCredential(profileName)
+        End Function
+
+        ''' <summary>Stores the profile again with the new password.</summary>
+        Public Shared Function UpdateProfile(ByVal profileName As String, ByVal password As String) As Boolean
+            RemoveProfile(profileName)
+            Return AddProfile(profileName, password)
+        End Function
+
+    End Class
+
+    ''' <summary>The online sign-ins kept for this session.</summary>
+    Public NotInheritable Class SessionState
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Sub Clear()
+            Global.Pelvera.SharePoint.Core.SPClaimsContext.ClearSessions()
+        End Sub
+
+    End Class
+
+    ''' <summary>Whether a text is a site address that can go into the favorites.</summary>
+    Public NotInheritable Class FavoriteValidator
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Function IsValidURL(ByVal url As String) As Boolean
+            Dim address As Uri = Nothing
+            Return Uri.TryCreate(url, UriKind.Absolute, address) AndAlso (address.Scheme = Uri.UriSchemeHttp OrElse address.Scheme = Uri.UriSchemeHttps)
+        End Function
+
+    End Class
+
+    ''' <summary>The program's remote session service, asked whether a browser sign-in to a site is active.</summary>
+    <System.ServiceModel.ServiceContract()>
+    Public Interface IRemoteService
+        <System.ServiceModel.OperationContract()>
+        Function IsActive(ByVal url As String) As Boolean
+    End Interface
+
+End Namespace
+
+Namespace SettingsStorage
+
+    ''' <summary>Settings kept as an XML file, under the names the site page calls (ConfigHelpers.SettingsFileStore).</summary>
+    Public NotInheritable Class SettingsFileStore(Of T As Class)
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Function LoadFromXml(ByVal filePath As String) As T
+            Return ConfigHelpers.SettingsFileStore(Of T).Load(filePath)
+        End Function
+
+        Public Shared Sub SaveToXml(ByVal settings As T, ByVal filePath As String)
+            ConfigHelpers.SettingsFileStore(Of T).Save(settings, filePath)
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace ActivityReports
+
+    ''' <summary>The connection settings the site page hands to the site connector.</summary>
+    Public NotInheritable Class AppContext
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>The request time-out in milliseconds (the files set none: the framework's default of 100 seconds).</summary>
+        Public Shared Function GetTimeout() As Integer
+            Return 100000
+        End Function
+
+    End Class
+
+End Namespace

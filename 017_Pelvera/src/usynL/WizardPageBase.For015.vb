@@ -1,0 +1,39 @@
+Imports System.ComponentModel
+Imports System.Windows.Forms
+
+Namespace usynL
+
+''' <summary>
+''' The page base's warning, banner and error-clearing members under the names the list exporter's site page
+''' (015 App.Export.Forms.SiteConnectionPage) and its designer use: each hands on to the FormView member it stands for.
+''' </summary>
+Partial Public Class WizardPageBase
+
+    ''' <summary>The page's banner description (FormView.Description).</summary>
+    <Browsable(False)>
+    Public Property ViewDescription() As String
+        Get
+            Return Description
+        End Get
+        Set(ByVal value As String)
+            Description = value
+        End Set
+    End Property
+
+    ''' <summary>The banner image of the page as its designer stores it (a resource text).</summary>
+    <Browsable(False)>
+    Public Property ImageStream() As String
+
+    ''' <summary>Marks the control with the page's error icon and shows the message (FormView.ShowErrorMessage).</summary>
+    Protected Sub ShowWarning(ByVal targetControl As Control, ByVal message As String, Optional ByVal caption As String = "", Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Exclamation)
+        ShowErrorMessage(targetControl, message, caption, buttons, icon)
+    End Sub
+
+    ''' <summary>Clears the page's error icons (FormView.ClearError), as each edit of the page's fields does.</summary>
+    Protected Sub ShowImportSettingsPage()
+        ClearError()
+    End Sub
+
+End Class
+
+End Namespace
