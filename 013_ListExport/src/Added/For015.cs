@@ -23,6 +23,12 @@ namespace Pelvera.SPListX.Exporting.Model
             return Load(taskName, taskName);
         }
 
+        /// <summary>The task wizard's settings: the saved task of the name, or new settings of the type for an empty name (Load).</summary>
+        public static TaskSettings CreateTaskSettings(string taskName, string taskType)
+        {
+            return Load(taskName, taskType);
+        }
+
         /// <summary>Makes these settings the settings of a new task of the name, in that task's own folder.</summary>
         public void CopyTask(string destinationTaskName)
         {

@@ -9,6 +9,8 @@ Namespace ActivityReports
         Property TaskSettings As TaskSettings
         ''' <summary>The connected source web (the site page hands it on when it saves).</summary>
         Property Web As SiteWebContext
+        ''' <summary>The credential the connected web was reached with.</summary>
+        ReadOnly Property Credential As System.Net.ICredentials
     End Interface
 
 End Namespace

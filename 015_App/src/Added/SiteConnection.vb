@@ -66,6 +66,13 @@ Public Class SiteWebContext
         End Get
     End Property
 
+    ''' <summary>The object that answers the web's server version (BuildVersion): its request manager.</summary>
+    Public ReadOnly Property ManagementObject As HttpRequestManager
+        Get
+            Return manager
+        End Get
+    End Property
+
     Public Sub Dispose() Implements IDisposable.Dispose
         manager = Nothing
     End Sub

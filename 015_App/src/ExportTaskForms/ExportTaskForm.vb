@@ -38,7 +38,7 @@ Namespace ExportTaskForms
         ''' Credential reads through this context, so Web must be assigned before Credential is
         ''' used.
         ''' </summary>
-        Public Property Web As SourceSiteContext
+        Public Property Web As SourceSiteContext Implements IExportTaskContext.Web
             Get
                 Return webContext
             End Get

@@ -27,7 +27,7 @@ Public Class ExportTaskView : Inherits usynL.FormViewBase : Implements IExportTa
     End Property
 
     Private m_Web As SourceSiteContext
-    Public Property Web As SourceSiteContext
+    Public Property Web As SourceSiteContext Implements IExportTaskContext.Web
         Get
             Return m_Web
         End Get

@@ -21,7 +21,7 @@ Namespace ExportTaskForms
         Public Property TaskSettings() As TaskSettings Implements IExportTaskContext.TaskSettings
 
         Private pCredentials As ICredentials
-        Public Overloads Property Web As SourceSiteContext
+        Public Overloads Property Web As SourceSiteContext Implements IExportTaskContext.Web
 
         ''' <summary>
         ''' Web must be assigned before this property is read. Each read calls CreateCredential
