@@ -41,3 +41,14 @@ Namespace ItemImport
     End Class
 
 End Namespace
+
+' The site pages (SiteConnectionPage, SiteCredentialsPage, BatchSourcePage) open the same dialog as
+' SearchResultsUI.ConnectionDialog (add a profile, then they reload their profile lists).
+Namespace SearchResultsUI
+
+    Public Class ConnectionDialog
+        Inherits ItemImport.AddProfileDialog
+
+    End Class
+
+End Namespace

@@ -51,6 +51,15 @@ Namespace AppEnvironment
             Return String.Empty
         End Function
 
+        Public Shared Function DecomposeUserDomian(ByVal profileName As String, ByRef userName As String, ByRef domainName As String) As Boolean
+            Return GetUserDomain(profileName, userName, domainName)
+        End Function
+
+        ''' <summary>The address of the program's help: the first commit names none, so it is empty.</summary>
+        Public Shared Function HelpUrl() As String
+            Return String.Empty
+        End Function
+
     End Class
 
 End Namespace

@@ -110,26 +110,6 @@ End Class
 
 Namespace SiteAccess
 
-    ''' <summary>The stored logon profiles under the names the site page calls (016's ProfileManagerBase).</summary>
-    Public Class CredentialHelper
-        Inherits Global.Pelvera.DMS.ProfileManagerBase
-
-        Public Shared Function IsUserExists(ByVal profileName As String) As Boolean
-            Return IsProfileExists(profileName)
-        End Function
-
-        Public Shared Function GetUserProfileCredentials(ByVal profileName As String) As ICredentials
-            Return GetNetworkCredential(profileName)
-        End Function
-
-        ''' <summary>Stores the profile again with the new password.</summary>
-        Public Shared Function UpdateProfile(ByVal profileName As String, ByVal password As String) As Boolean
-            RemoveProfile(profileName)
-            Return AddProfile(profileName, password)
-        End Function
-
-    End Class
-
     ''' <summary>The online sign-ins kept for this session.</summary>
     Public NotInheritable Class SessionState
 
@@ -161,6 +141,51 @@ Namespace SiteAccess
         <System.ServiceModel.OperationContract()>
         Function IsActive(ByVal url As String) As Boolean
     End Interface
+
+End Namespace
+
+Namespace AppEnvironment
+
+    ''' <summary>The stored logon profiles under the names the site pages call (016's ProfileManagerBase):
+    ''' SiteConnectionPage's IsUserExists/GetUserProfileCredentials/UpdateProfile, SiteCredentialsPage's *CredentialProfile*.</summary>
+    Public Class CredentialHelper
+        Inherits Global.Pelvera.DMS.ProfileManagerBase
+
+        Public Shared Function IsUserExists(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function GetUserProfileCredentials(ByVal profileName As String) As ICredentials
+            Return GetNetworkCredential(profileName)
+        End Function
+
+        ''' <summary>Stores the profile again with the new password.</summary>
+        Public Shared Function UpdateProfile(ByVal profileName As String, ByVal password As String) As Boolean
+            RemoveProfile(profileName)
+            Return AddProfile(profileName, password)
+        End Function
+
+        Public Shared Function IsCredentialProfileExists(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function GetCredentialProfile(ByVal profileName As String) As ICredentials
+            Return GetNetworkCredential(profileName)
+        End Function
+
+        Public Shared Function AddCredentialProfile(ByVal profileName As String, ByVal password As String) As Boolean
+            Return AddProfile(profileName, password)
+        End Function
+
+        Public Shared Function UpdateCredentialProfile(ByVal profileName As String, ByVal password As String) As Boolean
+            Return UpdateProfile(profileName, password)
+        End Function
+
+        Public Shared Function GetCredentialProfiles(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
+    End Class
 
 End Namespace
 
