@@ -2623,5 +2623,11 @@ Friend NotInheritable Class ReportStrings
     Friend Shared Function gbb() As String
         Return NameOf(gbb)
     End Function
+    Friend Shared Function ι() As String
+        Return NameOf(ι)
+    End Function
+    Friend Shared Function μ() As String
+        Return NameOf(μ)
+    End Function
 End Class
 End Namespace

@@ -4,8 +4,9 @@ Imports System.Windows.Forms
 Namespace usynL
 
 ''' <summary>
-''' The page base's warning, banner and error-clearing members under the names the list exporter's site page
-''' (015 App.Export.Forms.SiteConnectionPage) and its designer use: each hands on to the FormView member it stands for.
+''' The page base's warning, banner, error-clearing and re-show members under the names the list exporter's pages
+''' (015 App.Export.Forms.SiteConnectionPage and its designer, ExportRulesPage) use: each hands on to the FormView or
+''' navigator member it stands for.
 ''' </summary>
 Partial Public Class WizardPageBase
 
@@ -32,6 +33,11 @@ Partial Public Class WizardPageBase
     ''' <summary>Clears the page's error icons (FormView.ClearError), as each edit of the page's fields does.</summary>
     Protected Sub ShowImportSettingsPage()
         ClearError()
+    End Sub
+
+    ''' <summary>Shows this page again in its navigator (as a failed check leaves the user on it).</summary>
+    Protected Sub ActivateView()
+        Navigator.ActivateView(ViewName)
     End Sub
 
 End Class

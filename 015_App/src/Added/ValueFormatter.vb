@@ -1,0 +1,17 @@
+' Formatting.ValueFormatter.Quote: the export rules page, the search rule page and the activity log report put a value
+' into a rule or query through it. It is SecureStrings.ServerNameFormatter.FormatValue (a quoted literal) under the
+' name those files call.
+Namespace Formatting
+
+    Public NotInheritable Class ValueFormatter
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Function Quote(ByVal value As String) As String
+            Return SecureStrings.ServerNameFormatter.FormatValue(value)
+        End Function
+
+    End Class
+
+End Namespace
