@@ -16,10 +16,7 @@ Namespace WwqmCZ
         ''' </summary>
         Public Shared Function ValidateLocation(ByVal location As String, ByVal profileName As String, ByVal password As String, ByRef errorMessage As String, ByVal validationOption As Boolean) As Boolean
             Try
-                If Not Directory.Exists(location) Then
-                    errorMessage = String.Format("The location {0} can't be reached.", location)
-                    Return False
-                End If
+                ' A missing or unreachable folder throws; its message is the reason.
                 Directory.GetFileSystemEntries(location)
                 Return True
             Catch ex As Exception
