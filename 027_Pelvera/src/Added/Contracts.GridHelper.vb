@@ -18,6 +18,11 @@ Namespace Contracts
             DataGridHelper.LockWindowUpdate(handle)
         End Sub
 
+        ''' <summary>Locks painting of the active view's window; IntPtr.Zero ends the lock (bFim7Z).</summary>
+        Public Shared Sub SetActiveHandle(ByVal handle As IntPtr)
+            bFim7Z(handle)
+        End Sub
+
         ''' <summary>Locks the grid and sizes its columns to fill it (ended by PFlbh).</summary>
         Public Shared Sub Sz1ySZ(ByVal grid As DataGridView)
             DataGridHelper.FitColumns(grid)

@@ -1,10 +1,14 @@
 ' App2.TaskSettings2: the other version's name of the importer's task model. It is 010's
 ' Pelvera.Dockit.Importing.Model.TaskSettings (tables, reading, saving), which it inherits; the
-' members below are those its callers in 027 use and 010's model names otherwise.
+' members below are those its callers in 027 use under other names, or that 010's model lacks.
 Namespace App2
 
     Public Class TaskSettings2
         Inherits Pelvera.Dockit.Importing.Model.TaskSettings
+        Implements Contracts.ITaskSettings
+
+        Private _existingTaskName As String = String.Empty
+        Private _importInProgress As Boolean
 
         Public Sub New(ByVal taskname As String, ByVal type As String)
             MyBase.New(taskname, type)
@@ -14,6 +18,59 @@ Namespace App2
             MyBase.New(taskname, type, tasksettingspath)
         End Sub
 
+        ''' <summary>The task's file options (010's FileOptions).</summary>
+        Public ReadOnly Property FileSettings() As Pelvera.Dockit.Importing.Model.FileOptions
+            Get
+                Return FileOptions
+            End Get
+        End Property
+
+        Public ReadOnly Property TaskTypeName() As String Implements Contracts.ITaskSettings.TaskType
+            Get
+                Return TaskType
+            End Get
+        End Property
+
+        ''' <summary>The name under which the task is already saved; empty for a new task.</summary>
+        Public Property ExistingTaskName() As String Implements Contracts.ITaskSettings.ExistingTaskName
+            Get
+                Return _existingTaskName
+            End Get
+            Set(ByVal value As String)
+                _existingTaskName = value
+            End Set
+        End Property
+
+        ''' <summary>An import of the task is under way (ReimportItemsForm sets it before a re-import).</summary>
+        Public Sub SetImportInProgress(ByVal value As Boolean)
+            _importInProgress = value
+        End Sub
+
+        ''' <summary>The settings can't be changed while an import of the task is under way.</summary>
+        Public Function IsSettingsLocked() As Boolean
+            Return _importInProgress
+        End Function
+
     End Class
+
+    ''' <summary>The holder of a task's settings: the task navigators (TaskNavigation).</summary>
+    Public Interface ITaskSettingsHost
+        Property Tasksettings() As TaskSettings2
+    End Interface
+
+    ''' <summary>The import wizard's navigator as its views see it: the holder of the task's settings.</summary>
+    Public Interface ImportWizardNavigator
+        Inherits ITaskSettingsHost
+    End Interface
+
+End Namespace
+
+Namespace Contracts
+
+    ''' <summary>The task settings as the other version's views read them.</summary>
+    Public Interface ITaskSettings
+        ReadOnly Property TaskType() As String
+        Property ExistingTaskName() As String
+    End Interface
 
 End Namespace

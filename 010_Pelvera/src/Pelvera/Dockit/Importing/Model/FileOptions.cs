@@ -7,7 +7,7 @@ namespace Pelvera.Dockit.Importing.Model
     /// <summary>
     /// Represents the options to be defined for importing various file types.
     /// </summary>
-    public class FileOptions : SingleRowTable
+    public partial class FileOptions : SingleRowTable
     {
         /// <summary>
         /// Contains the options for handling files that already exist in the destination.
@@ -37,7 +37,8 @@ namespace Pelvera.Dockit.Importing.Model
             OverwriteFile = Overwrite,
             DoNotImport = DontOverwrite,
             Rename = CreateNewFile,
-            Newversion = CreateNewVersion
+            Newversion = CreateNewVersion,
+            RenameImportFile = CreateNewFile
         };
         /// <summary>
         /// Defines the options available when the latest version is under editing
@@ -59,7 +60,10 @@ namespace Pelvera.Dockit.Importing.Model
             /// <summary>027's wizard pages' names of CheckIn (shown and saved as the check-in option) and Overwrite.</summary>
             Unspecified = CheckIn,
             CheckInAfterMigration = CheckIn,
-            OverwriteCheckOut = Overwrite
+            OverwriteCheckOut = Overwrite,
+            LeaveItemAsIs = LeaveAsIs,
+            OverWriteItem = Overwrite,
+            CheckinItem = CheckIn
         };
         /// <summary>
         /// Defines the documnet status after importing the source.
