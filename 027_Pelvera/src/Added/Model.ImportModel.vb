@@ -16,4 +16,9 @@ Namespace ImportModel
 
     End Class
 
+    ''' <summary>The holder of a task's settings: the task wizard's pages (TaskWizard2).</summary>
+    Public Interface ITaskSettingsOwner
+        Property Tasksettings() As ContentSource
+    End Interface
+
 End Namespace
