@@ -14,6 +14,10 @@ Namespace ApplicationHost
 
     Public Class DocumentWithMacro
         Inherits Document
+
+        ''' <summary>The wizard action the document was opened for.</summary>
+        Public Property ActionName() As String = String.Empty
+
     End Class
 
 End Namespace

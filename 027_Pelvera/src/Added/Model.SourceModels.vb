@@ -6,6 +6,19 @@ Namespace SourceModels
 
     Public Class WizardContext
         Inherits ApplicationHost.DocumentWithMacro
+
+        Private ReadOnly _profileData As New CheckOutSettings()
+
+        ''' <summary>The existing-file and checked-out-file settings of the wizard's task.</summary>
+        Public ReadOnly Property ProfileData() As CheckOutSettings
+            Get
+                Return _profileData
+            End Get
+        End Property
+
+        ''' <summary>The task's settings can't be changed (the pages show them disabled).</summary>
+        Public Property IsLocked() As Boolean
+
     End Class
 
 End Namespace

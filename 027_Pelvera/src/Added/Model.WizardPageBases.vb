@@ -14,6 +14,24 @@ Namespace ReportData
             MyBase.New(viewName)
         End Sub
 
+        ''' <summary>The wizard context the page reads and writes (given to the page's constructor).</summary>
+        Protected Property Context() As SourceModels.WizardContext
+
+        ''' <summary>Marks the page changed or unchanged (IsDirty).</summary>
+        Protected Sub SetDirty(ByVal value As Boolean)
+            IsDirty = value
+        End Sub
+
+        ''' <summary>Shows a validation message at a control (ShowMessage).</summary>
+        Protected Sub ShowValidationError(ByVal targetControl As System.Windows.Forms.Control, ByVal message As String)
+            ShowMessage(targetControl, message)
+        End Sub
+
+        ''' <summary>Clears the shown validation mark (ClearError).</summary>
+        Protected Sub ClearValidationError()
+            ClearError()
+        End Sub
+
     End Class
 
 End Namespace

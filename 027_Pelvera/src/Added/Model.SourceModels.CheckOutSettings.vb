@@ -1,0 +1,34 @@
+Namespace SourceModels
+
+    ''' <summary>
+    ''' The existing-file and checked-out-file settings of the other version's import wizard, held by its
+    ''' wizard context (WizardContext.ProfileData) and read and written by its pages (App/Credentials).
+    ''' </summary>
+    Public Class CheckOutSettings
+
+        Public Enum ExistingFileSettingsOptions
+            DoNotOverwriteExisting = 0
+            OverwriteExisting
+            OverwriteExistingIgnoringCheckedOutFiles
+            OverwriteWithSpecificFilter
+        End Enum
+
+        Public Enum CheckedOutUserOptions
+            SkipCheckedOutFile = 0
+            CheckOutFileToObjectLevelConfiguredAccount
+            CheckOutFileToObjectOwningActiveDirectoryAccount
+        End Enum
+
+        Public Property ExistingFileSettings() As ExistingFileSettingsOptions
+        Public Property CheckedOutUserOption() As CheckedOutUserOptions
+
+        ''' <summary>The file and folder name filters of OverwriteWithSpecificFilter.</summary>
+        Public Property FileNameFilter() As String = String.Empty
+        Public Property FolderNameFilter() As String = String.Empty
+
+        Public Property IgnoreCheckedOutFiles() As Boolean
+        Public Property UpdateReferencesInWebParts() As Boolean
+
+    End Class
+
+End Namespace
