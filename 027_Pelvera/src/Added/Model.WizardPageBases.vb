@@ -32,6 +32,31 @@ Namespace ReportData
             ClearError()
         End Sub
 
+        ''' <summary>Clears the validation mark shown at a control.</summary>
+        Protected Sub ClearValidationError(ByVal targetControl As System.Windows.Forms.Control)
+            ClearError()
+        End Sub
+
+        ''' <summary>Marks the page changed or unchanged (SetDirty).</summary>
+        Protected Sub SetModified(ByVal value As Boolean)
+            SetDirty(value)
+        End Sub
+
+        ''' <summary>The page's banner title (ViewTitle).</summary>
+        Protected Sub SetPageTitle(ByVal title As String)
+            ViewTitle = title
+        End Sub
+
+        ''' <summary>The page's banner description (PageDescription).</summary>
+        Protected Sub SetPageDescription(ByVal description As String)
+            PageDescription = description
+        End Sub
+
+        ''' <summary>The wizard that shows the page (its navigator).</summary>
+        Protected Function GetWizard() As SourceModels.WizardHost
+            Return CType(Navigator, SourceModels.WizardHost)
+        End Function
+
     End Class
 
 End Namespace
