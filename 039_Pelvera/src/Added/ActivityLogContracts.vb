@@ -16,12 +16,17 @@ Namespace usynL
         Public Function GetStateString() As String
             Return Key
         End Function
+
+        Public Function GetTaskName() As String
+            Return Key
+        End Function
     End Class
 
     Public Class ProgressReporter
         Inherits StatusDialogController
 
         Public Event StatusChanged(ByVal sender As Object, ByVal e As StatusEventArgs)
+        Public Event RunTask(ByVal sender As Object, ByVal e As StatusEventArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
@@ -33,10 +38,23 @@ Namespace usynL
 
         Private Sub OnProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
             RaiseEvent StatusChanged(sender, New StatusEventArgs(e.Key, e.Argument))
+            RaiseEvent RunTask(sender, New StatusEventArgs(e.Key, e.Argument))
         End Sub
 
         Public Sub SetProcessStatus(ByVal sender As Object, ByVal key As String, ByVal args As Object)
             Run(sender, key, args)
+        End Sub
+
+        Public Sub PerformTask(ByVal sender As Object, ByVal key As String, ByVal args As Object)
+            Run(sender, key, args)
+        End Sub
+
+        Public Sub SetDisplayMarquee(ByVal marquee As Boolean)
+            ProgressMarquee = marquee
+        End Sub
+
+        Public Sub ChangeText(ByVal statusText As String, ByVal percent As Integer)
+            UpdateStatus(statusText, percent)
         End Sub
     End Class
 

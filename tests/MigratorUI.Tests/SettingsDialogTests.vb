@@ -1,0 +1,42 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Pelvera.XPlica
+
+' Job 6 of the migrator UI (039): the proxy settings dialog saves what the task runner (018's TaskRunnerCore) reads
+' back from the configuration folder. The program data root is a folder of this test's own.
+Public Class SettingsDialogTests
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(Path.GetTempPath(), "MigratorUI.Tests"))
+        Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
+        writer.ErrorLogPath = Path.GetTempPath()
+    End Sub
+
+    Private Shared Function Find(Of TControl As Control)(ByVal owner As Form, ByVal name As String) As TControl
+        Return DirectCast(owner.Controls.Find(name, True)(0), TControl)
+    End Function
+
+    <Fact>
+    Public Sub ProxySettingsOkSavesTheManualProxyTheRunnerReads()
+        Dim file As String = Path.Combine(TaskManagerBase.ConfigFolderPath, "HttpProxySettings.xml")
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+
+        Using dialog As New MetadataViewer.ProxySettingsForm()
+            dialog.Show()
+            Find(Of RadioButton)(dialog, "ManualProxyRadioButton").Checked = True
+            Find(Of TextBox)(dialog, "ProxyAddressTextBox").Text = "proxy.test.local"
+            Find(Of TextBox)(dialog, "ProxyPortTextBox").Text = "3128"
+            Find(Of TextBox)(dialog, "ProxyExceptionTextBox").Text = "intranet.local"
+            Find(Of RadioButton)(dialog, "defaultCredentialRadioButton").Checked = True
+            Find(Of Button)(dialog, "OK_Button").PerformClick()
+            Assert.Equal(DialogResult.OK, dialog.DialogResult)
+        End Using
+
+        Dim saved As HttpProxySettings = XmlSerializationManager(Of HttpProxySettings).Deserialize(file)
+        Assert.Equal(ProxyKind.Manual, saved.Kind)
+        Dim proxy As System.Net.WebProxy = saved.GetWebProxy()
+        Assert.Equal(New Uri("http://proxy.test.local:3128"), proxy.Address)
+        Assert.Contains("intranet.local", proxy.BypassList(0))
+    End Sub
+
+End Class
