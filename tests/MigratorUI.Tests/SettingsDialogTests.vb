@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports Pelvera.XPlica
 
-' Job 6 of the migrator UI (039): the proxy settings dialog saves what the task runner (018's TaskRunnerCore) reads
-' back from the configuration folder. The program data root is a folder of this test's own.
+' Job 6 of the migrator UI (039): the proxy and agent settings dialogs save what the task runner (018's TaskRunnerCore)
+' reads back from the configuration folder. The program data root is a folder of this test's own.
 Public Class SettingsDialogTests
 
     Public Sub New()
@@ -37,6 +37,32 @@ Public Class SettingsDialogTests
         Dim proxy As System.Net.WebProxy = saved.GetWebProxy()
         Assert.Equal(New Uri("http://proxy.test.local:3128"), proxy.Address)
         Assert.Contains("intranet.local", proxy.BypassList(0))
+    End Sub
+
+    <Fact>
+    Public Sub AgentSettingsSaveKeepsTheProxyAndShowsTheAgentsAgain()
+        Dim file As String = AppHost.AccountSettingsStore.GetSettingsFolder() & ExportWizard.Strings2.GetProxySettingsFileName()
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+        Directory.CreateDirectory(AppHost.AccountSettingsStore.GetSettingsFolder())
+        XmlSerializationManager(Of HttpProxySettings).Serialize(New HttpProxySettings With {.Kind = ProxyKind.Manual, .Address = "proxy.test.local", .Port = "3128"}, file)
+
+        Using dialog As New MetadataViewer.SharePointSettingsForm()
+            dialog.Show()
+            Find(Of TextBox)(dialog, ExportWizard.Strings2.GetSourceServerTextBoxName()).Text = "source.test.local"
+            Find(Of TextBox)(dialog, ExportWizard.Strings2.GetSourcePortTextBoxName()).Text = "8081"
+            Find(Of TextBox)(dialog, ExportWizard.Strings2.GetTargetServerTextBoxName()).Text = "target.test.local"
+            Find(Of TextBox)(dialog, ExportWizard.Strings2.GetTargetPortTextBoxName()).Text = "8082"
+            Find(Of Button)(dialog, ExportWizard.Strings2.GetSaveButtonName()).PerformClick()
+        End Using
+
+        Dim saved As HttpProxySettings = XmlSerializationManager(Of HttpProxySettings).Deserialize(file)
+        Assert.Equal("8082", saved.TargetAgentPort)
+        Assert.Equal("proxy.test.local", saved.Address)
+        Using dialog As New MetadataViewer.SharePointSettingsForm()
+            dialog.Show()
+            Assert.Equal("source.test.local", Find(Of TextBox)(dialog, ExportWizard.Strings2.GetSourceServerTextBoxName()).Text)
+            Assert.Equal("8081", Find(Of TextBox)(dialog, ExportWizard.Strings2.GetSourcePortTextBoxName()).Text)
+        End Using
     End Sub
 
 End Class

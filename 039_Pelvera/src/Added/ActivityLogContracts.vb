@@ -20,6 +20,10 @@ Namespace usynL
         Public Function GetTaskName() As String
             Return Key
         End Function
+
+        Public Function GetStatus() As String
+            Return Key
+        End Function
     End Class
 
     Public Class ProgressReporter
@@ -47,6 +51,19 @@ Namespace usynL
 
         Public Sub PerformTask(ByVal sender As Object, ByVal key As String, ByVal args As Object)
             Run(sender, key, args)
+        End Sub
+
+        Public Sub RaiseStatus(ByVal sender As Object, ByVal key As String, ByVal args As Object)
+            Run(sender, key, args)
+        End Sub
+
+        ''' <summary>Shows the status dialog's progress as busy (a marquee) or not.</summary>
+        Public Sub SetBusy(ByVal busy As Boolean)
+            ProgressMarquee = busy
+        End Sub
+
+        Public Sub SetStatusMessage(ByVal statusText As String)
+            UpdateStatus(statusText)
         End Sub
 
         Public Sub SetDisplayMarquee(ByVal marquee As Boolean)
