@@ -1,5 +1,5 @@
 ' The migrator UI's stored credential profiles (AppHost.CredentialStore), declared nowhere in the first commit and
-' written from its callers (MetadataViewer's proxy settings, profile manager and sign-in dialogs): a thin class over
+' written from its callers (MetadataViewer's proxy settings, profile manager, sign-in dialogs and credential prompt): a thin class over
 ' part 016's profile store, Pelvera.DMS.ProfileManagerBase, as 015's and 022's CredentialStore are.
 Imports System.Net
 Imports Pelvera.DMS
@@ -18,6 +18,17 @@ Namespace AppHost
 
         ''' <summary>Stores a new profile with its password (the add profile dialog).</summary>
         Public Shared Function CreateCredentials(ByVal profileName As String, ByVal password As String) As Boolean
+            Return ProfileManagerBase.AddProfile(profileName, password)
+        End Function
+
+        ''' <summary>Stores a new profile (the credential prompt).</summary>
+        Public Shared Function AddCredential(ByVal profileName As String, ByVal password As String) As Boolean
+            Return ProfileManagerBase.AddProfile(profileName, password)
+        End Function
+
+        ''' <summary>Replaces the stored password of the profile.</summary>
+        Public Shared Function UpdateCredentialInternal(ByVal profileName As String, ByVal password As String) As Boolean
+            ProfileManagerBase.RemoveProfile(profileName)
             Return ProfileManagerBase.AddProfile(profileName, password)
         End Function
 
