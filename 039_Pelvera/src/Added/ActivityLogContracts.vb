@@ -24,6 +24,18 @@ Namespace usynL
         Public Function GetStatus() As String
             Return Key
         End Function
+
+        Public ReadOnly Property CommandName() As String
+            Get
+                Return Key
+            End Get
+        End Property
+
+        Public ReadOnly Property Data() As Object
+            Get
+                Return Argument
+            End Get
+        End Property
     End Class
 
     Public Class ProgressReporter
@@ -31,6 +43,7 @@ Namespace usynL
 
         Public Event StatusChanged(ByVal sender As Object, ByVal e As StatusEventArgs)
         Public Event RunTask(ByVal sender As Object, ByVal e As StatusEventArgs)
+        Public Event StatusUpdated(ByVal sender As Object, ByVal e As StatusEventArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
@@ -43,6 +56,7 @@ Namespace usynL
         Private Sub OnProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
             RaiseEvent StatusChanged(sender, New StatusEventArgs(e.Key, e.Argument))
             RaiseEvent RunTask(sender, New StatusEventArgs(e.Key, e.Argument))
+            RaiseEvent StatusUpdated(sender, New StatusEventArgs(e.Key, e.Argument))
         End Sub
 
         Public Sub SetProcessStatus(ByVal sender As Object, ByVal key As String, ByVal args As Object)
@@ -51,6 +65,14 @@ Namespace usynL
 
         Public Sub PerformTask(ByVal sender As Object, ByVal key As String, ByVal args As Object)
             Run(sender, key, args)
+        End Sub
+
+        Public Sub RequestStatusUpdate(ByVal sender As Object, ByVal key As String, ByVal args As Object)
+            Run(sender, key, args)
+        End Sub
+
+        Public Sub SetVisiiblity(ByVal visible As Boolean)
+            ProgressVisible = visible
         End Sub
 
         Public Sub RaiseStatus(ByVal sender As Object, ByVal key As String, ByVal args As Object)

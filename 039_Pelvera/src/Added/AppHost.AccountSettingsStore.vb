@@ -21,6 +21,19 @@ Namespace AppHost
             Return TaskManagerBase.ConfigFolderPath
         End Function
 
+        ''' <summary>The user's own data folder (the site dashboard's cache).</summary>
+        Public Shared Function GetUserFolder() As String
+            Return TaskManagerBase.CommonUserDataPath
+        End Function
+
+        ''' <summary>The product instance name that the site activity service (004's ServiceHostController) puts in its
+        ''' pipe address: the product's short name, else the program's file name.</summary>
+        Public Shared Function GetXPlicaServiceName() As String
+            Dim name As String = Pelvera.Windows.Application.Usage.Product.ShortName
+            If String.IsNullOrEmpty(name) Then name = System.IO.Path.GetFileNameWithoutExtension(System.Windows.Forms.Application.ExecutablePath)
+            Return name
+        End Function
+
         ''' <summary>Splits "domain\user" (or "user@domain") of a profile name; False when it has no domain.</summary>
         Public Shared Function TryGetUserNameAndDomain(ByVal profileName As String, ByRef userName As String, ByRef domain As String) As Boolean
             Return ProfileManagerBase.SplitUserAndDomain(profileName, userName, domain)
