@@ -37,6 +37,7 @@ Public Class SettingsDialogTests
         Dim proxy As System.Net.WebProxy = saved.GetWebProxy()
         Assert.Equal(New Uri("http://proxy.test.local:3128"), proxy.Address)
         Assert.Contains("intranet.local", proxy.BypassList(0))
+        Assert.True(proxy.UseDefaultCredentials)
     End Sub
 
     <Fact>

@@ -55,9 +55,9 @@ namespace Pelvera.XPlica
 
             try
             {
-                if (Kind != ProxyKind.NoProxy)
+                if (Kind != ProxyKind.NoProxy && Kind != ProxyKind.NotUsed && Kind != ProxyKind.DoNotUseProxy)
                 {
-                    if (Kind == ProxyKind.UseBrowserSettings)
+                    if (Kind == ProxyKind.UseBrowserSettings || Kind == ProxyKind.IE)
                     {
                         // GetDefaultProxy is obsolete but still returns the settings configured
                         // for Internet Explorer.
@@ -95,13 +95,13 @@ namespace Pelvera.XPlica
 
                     // Credentials apply to the browser-settings proxy too; any other credential
                     // kind leaves the proxy's default credentials.
-                    if (CredentialKind == ProxyCredentialKind.UseDefaultCredential)
+                    if (CredentialKind == ProxyCredentialKind.UseDefaultCredential || CredentialKind == ProxyCredentialKind.UseDefaultCredentials)
                     {
                         webProxy.UseDefaultCredentials = true;
                         webProxy.Credentials = CredentialCache.DefaultNetworkCredentials;
                         
                     }
-                    else if (CredentialKind == ProxyCredentialKind.UseProfile)
+                    else if (CredentialKind == ProxyCredentialKind.UseProfile || CredentialKind == ProxyCredentialKind.UseSpecificCredentials)
                     {
                         webProxy.UseDefaultCredentials = false;
                         webProxy.Credentials = ProfileManagerBase.GetNetworkCredential(ProfileName);
