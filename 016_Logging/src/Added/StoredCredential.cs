@@ -1,5 +1,5 @@
 // The Windows credential store under the name that the profile and credential managers of 015 and 027 call
-// (Pelvera.Windows.Management.StoredCredential), written from its callers: the stored logon profiles are kept by
+// (Pelvera.Windows.Management.StoredCredential), and 039's profile manager too, written from its callers: the stored logon profiles are kept by
 // Pelvera.DMS.ProfileManagerBase, to which it hands on. One copy for both parts (each had written its own).
 namespace Pelvera.Windows.Management
 {
@@ -10,7 +10,9 @@ namespace Pelvera.Windows.Management
         DomainPassword,
         Enterprise,
         /// <summary>015's name for <see cref="Generic"/>.</summary>
-        GenericCredential = Generic
+        GenericCredential = Generic,
+        /// <summary>039's name for a user name and password.</summary>
+        UsernamePassword
     }
 
     /// <summary>Stored logon credentials, kept by their name in the profiles' store.</summary>
