@@ -16,7 +16,7 @@ Namespace App.Scheduling
             Get
                 ' Finish is offered on the last page or outside wizard mode. Or evaluates both
                 ' sides, so IsWizardMode is always called.
-                Return Navigator.NextViewName = String.Empty Or Not TaskWizard.WizardForm.IsWizardMode(Me.ParentForm)
+                Return Navigator.NextViewName = String.Empty Or Not Pelvera.Windows.Application.UI.WizardForm.IsWizardMode(Me.ParentForm)
             End Get
         End Property
         Public ReadOnly Property SupportsNext() As Boolean Implements Pelvera.Windows.Application.UI.IWizardViewTransition.SupportsNext

@@ -4,7 +4,7 @@ Namespace Pelvera.Windows.Application.UI
     ''' and image above the derived form's own controls, and the Finish, Next, Cancel and
     ''' view-options buttons below them. Finish closes with OK, Cancel with Cancel.
     ''' </summary>
-    Public Class WizardForm
+    Partial Public Class WizardForm
         Inherits System.Windows.Forms.Form
 
         Private ReadOnly _headerPanel As New Panel()
