@@ -36,6 +36,87 @@ namespace Pelvera.Dockit.Importing.Model
         {
             get { return !DoNotImportWithErrors; }
         }
+
+        // The names App/Scheduling/FileOptionsView calls (TaskSettings2.ExportSourceUserOptions()).
+        public ExistingFileSettingsOptions GetExistingFileSettingsOptions()
+        {
+            return Option;
+        }
+
+        public void SetExistingFileSettingsOptions(ExistingFileSettingsOptions value)
+        {
+            Option = value;
+        }
+
+        public string GetExistingFilePrepand()
+        {
+            return PrependText;
+        }
+
+        public void SetExistingFilePrepand(string value)
+        {
+            PrependText = value;
+        }
+
+        public string GetExistingFileAppend()
+        {
+            return AppendText;
+        }
+
+        public void SetExistingFileAppend(string value)
+        {
+            AppendText = value;
+        }
+
+        public CheckedOutUserOptions GetCheckedOutOptions()
+        {
+            return UserCheckedOutAction;
+        }
+
+        public void SetCheckedOutOptions(CheckedOutUserOptions value)
+        {
+            UserCheckedOutAction = value;
+        }
+
+        public bool GetSupressVersionSettings()
+        {
+            return VersionSuppressRequired;
+        }
+
+        public void SetSupressVerionSettings(bool value)
+        {
+            VersionSuppressRequired = value;
+        }
+
+        /// <summary>
+        /// Files with errors or warnings are not imported (DoNotImportWithErrors): the view's
+        /// "migrate with errors or warnings" box is its inverse, as the twin FileOptionsPage's is.
+        /// </summary>
+        public bool MigrateDocuments()
+        {
+            return DoNotImportWithErrors;
+        }
+
+        public void SetMigrateDocuments(bool value)
+        {
+            DoNotImportWithErrors = value;
+        }
+    }
+}
+
+namespace Pelvera.Dockit.Importing.Model
+{
+    /// <summary>
+    /// The other version's schedule options (TaskSettings2.GetScheduleOptions()): its "frequent
+    /// update" is the incremental migration – where FileOptionsView locks the file options under
+    /// PerformFrequentUpdate, its twin FileOptionsPage does so under PerformIncrementalMigration.
+    /// </summary>
+    public partial class IncrementalMigrationDetails
+    {
+        public bool PerformFrequentUpdate()
+        {
+            return PerformIncrementalMigration;
+        }
     }
 }
 

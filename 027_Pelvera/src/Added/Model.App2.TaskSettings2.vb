@@ -41,6 +41,32 @@ Namespace App2
             End Set
         End Property
 
+        ''' <summary>The task's file options under the name FileOptionsView calls (010's FileOptions).</summary>
+        Public Function ExportSourceUserOptions() As Pelvera.Dockit.Importing.Model.FileOptions
+            Return FileOptions
+        End Function
+
+        ''' <summary>The task's schedule options: its frequent (incremental) update.</summary>
+        Public Function GetScheduleOptions() As Pelvera.Dockit.Importing.Model.IncrementalMigrationDetails
+            Return IncrementalMigrationDetails
+        End Function
+
+        ''' <summary>
+        ''' The fail-safe settings apply to a re-import of the task: where FileOptionsView locks the file
+        ''' options under this test, its twin FileOptionsPage does so under IsTaskReimport.
+        ''' </summary>
+        Public Function IsApplicableFailsafeSettings() As Boolean
+            Return IsTaskReimport
+        End Function
+
+        ''' <summary>
+        ''' The task's provider as FileOptionsView compares it (with ResourceStrings.ProviderNone, where its
+        ''' twin FileOptionsPage compares the task type with the task-based type): the task type.
+        ''' </summary>
+        Public Function GetProviderName() As String Implements Contracts.ITaskSettings.GetProviderName
+            Return TaskType
+        End Function
+
         ''' <summary>An import of the task is under way (ReimportItemsForm sets it before a re-import).</summary>
         Public Sub SetImportInProgress(ByVal value As Boolean)
             _importInProgress = value
@@ -63,6 +89,11 @@ Namespace App2
         Inherits ITaskSettingsHost
     End Interface
 
+    ''' <summary>The navigator of one task as FileOptionsView casts it: the holder of the task's settings.</summary>
+    Public Interface SingleTask
+        Inherits ITaskSettingsHost
+    End Interface
+
 End Namespace
 
 Namespace Contracts
@@ -71,6 +102,7 @@ Namespace Contracts
     Public Interface ITaskSettings
         ReadOnly Property TaskType() As String
         Property ExistingTaskName() As String
+        Function GetProviderName() As String
     End Interface
 
 End Namespace

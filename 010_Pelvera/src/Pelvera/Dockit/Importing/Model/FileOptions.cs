@@ -38,7 +38,8 @@ namespace Pelvera.Dockit.Importing.Model
             DoNotImport = DontOverwrite,
             Rename = CreateNewFile,
             Newversion = CreateNewVersion,
-            RenameImportFile = CreateNewFile
+            RenameImportFile = CreateNewFile,
+            DonotOverwriteFile = DontOverwrite
         };
         /// <summary>
         /// Defines the options available when the latest version is under editing

@@ -8,7 +8,7 @@ namespace Pelvera.Dockit.Importing.Model
     /// only changed source items are imported, and which change window counts. Written from its callers (the file
     /// options page and the runner's change filter).
     /// </summary>
-    public class IncrementalMigrationDetails : SingleRowTable
+    public partial class IncrementalMigrationDetails : SingleRowTable
     {
         /// <summary>
         /// The change windows the runner's filter knows.
