@@ -55,7 +55,7 @@ Namespace Pelvera.XPlica.UIManagement.Wizards
     End Class
 
     ''' <summary>The view names and messages of the default navigator and the texts of the file options page.</summary>
-    Friend NotInheritable Class Resources
+    Partial Friend NotInheritable Class Resources
         Public Const [ContentTypeViewName] As String = NameOf([ContentTypeViewName])
         Public Const [CredentialViewName] As String = NameOf([CredentialViewName])
         Public Const [DestinationUrlViewName] As String = NameOf([DestinationUrlViewName])
