@@ -76,7 +76,7 @@ Namespace Pelvera.XPlica.UIManagement.Dialogs
 
     ''' <summary>The item-selection dialog's resource texts (a string table no file holds): each key returns itself.</summary>
     Friend NotInheritable Class ResourceUtils
-        Public Shared Function GetString(ByVal key As String, Optional ByVal ignoreCase As Boolean = False) As String
+        Public Shared Function GetString(ByVal key As String, Optional ByVal receivedString As Boolean = False) As String
             Return key
         End Function
     End Class
