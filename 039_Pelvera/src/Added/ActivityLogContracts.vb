@@ -16,12 +16,34 @@ Namespace usynL
         Public Function GetStateString() As String
             Return Key
         End Function
+
+        Public Function GetTaskName() As String
+            Return Key
+        End Function
+
+        Public Function GetStatus() As String
+            Return Key
+        End Function
+
+        Public ReadOnly Property CommandName() As String
+            Get
+                Return Key
+            End Get
+        End Property
+
+        Public ReadOnly Property Data() As Object
+            Get
+                Return Argument
+            End Get
+        End Property
     End Class
 
     Public Class ProgressReporter
         Inherits StatusDialogController
 
         Public Event StatusChanged(ByVal sender As Object, ByVal e As StatusEventArgs)
+        Public Event RunTask(ByVal sender As Object, ByVal e As StatusEventArgs)
+        Public Event StatusUpdated(ByVal sender As Object, ByVal e As StatusEventArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
@@ -33,10 +55,45 @@ Namespace usynL
 
         Private Sub OnProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
             RaiseEvent StatusChanged(sender, New StatusEventArgs(e.Key, e.Argument))
+            RaiseEvent RunTask(sender, New StatusEventArgs(e.Key, e.Argument))
+            RaiseEvent StatusUpdated(sender, New StatusEventArgs(e.Key, e.Argument))
         End Sub
 
         Public Sub SetProcessStatus(ByVal sender As Object, ByVal key As String, ByVal args As Object)
             Run(sender, key, args)
+        End Sub
+
+        Public Sub PerformTask(ByVal sender As Object, ByVal key As String, ByVal args As Object)
+            Run(sender, key, args)
+        End Sub
+
+        Public Sub RequestStatusUpdate(ByVal sender As Object, ByVal key As String, ByVal args As Object)
+            Run(sender, key, args)
+        End Sub
+
+        Public Sub SetVisiiblity(ByVal visible As Boolean)
+            ProgressVisible = visible
+        End Sub
+
+        Public Sub RaiseStatus(ByVal sender As Object, ByVal key As String, ByVal args As Object)
+            Run(sender, key, args)
+        End Sub
+
+        ''' <summary>Shows the status dialog's progress as busy (a marquee) or not.</summary>
+        Public Sub SetBusy(ByVal busy As Boolean)
+            ProgressMarquee = busy
+        End Sub
+
+        Public Sub SetStatusMessage(ByVal statusText As String)
+            UpdateStatus(statusText)
+        End Sub
+
+        Public Sub SetDisplayMarquee(ByVal marquee As Boolean)
+            ProgressMarquee = marquee
+        End Sub
+
+        Public Sub ChangeText(ByVal statusText As String, ByVal percent As Integer)
+            UpdateStatus(statusText, percent)
         End Sub
     End Class
 
