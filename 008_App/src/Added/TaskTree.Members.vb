@@ -1,29 +1,6 @@
 ' Classes and members of the list-exporter task manager that its files use and that no file holds.
 Imports System.ServiceModel
 
-''' <summary>A category of the task list (colour band and name).</summary>
-Public Class CategoryItem
-    Public Sub New(ByVal delimiterColor As Color, ByVal categoryName As String)
-        Me.DelimiterColor = delimiterColor
-        Me.CategoryName = categoryName
-    End Sub
-    Public ReadOnly Property DelimiterColor As Color
-    Public ReadOnly Property CategoryName As String
-    Public ReadOnly Property Name As String
-        Get
-            Return CategoryName
-        End Get
-    End Property
-    Public ReadOnly Property TaskListName As String
-        Get
-            Return CategoryName
-        End Get
-    End Property
-    Public Overrides Function ToString() As String
-        Return CategoryName
-    End Function
-End Class
-
 ''' <summary>A label and value shown in a task's details.</summary>
 Public Class DetailItem
     Public Sub New(ByVal label As String, ByVal value As String)

@@ -8,7 +8,7 @@ Namespace AppEnvironment
 
         Private ReadOnly taskTable As New DataTable()
 
-        Private Sub New()
+        Public Sub New()
         End Sub
 
         ''' <summary>The folder that holds the saved tasks, one folder each.</summary>
@@ -59,6 +59,23 @@ Namespace AppEnvironment
         Public Shared Function HelpUrl() As String
             Return String.Empty
         End Function
+
+        ''' <summary>The program's data folder (ConfigHelpers.AppDataPaths), which holds the task categories.</summary>
+        Public Shared Function GetDataFolder() As String
+            Return ConfigHelpers.AppDataPaths.GetDataFolder().TrimEnd(Path.DirectorySeparatorChar)
+        End Function
+
+        ''' <summary>Whether a task name holds no character that a file name can't hold (the task is saved in a folder of its name).</summary>
+        Public Shared Function IsValidTaskName(ByVal taskName As String) As Boolean
+            Return Global.ExportHostModel.PathValidator.IsValid(taskName)
+        End Function
+
+        ''' <summary>Whether the task being edited is to run at once (the schedule page's Run now option).</summary>
+        Public Shared ReadOnly Property RunNow As Boolean
+
+        Public Shared Sub SetRunNow(ByVal runNow As Boolean)
+            _RunNow = runNow
+        End Sub
 
     End Class
 

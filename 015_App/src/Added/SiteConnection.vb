@@ -185,6 +185,25 @@ Namespace AppEnvironment
             Return GetProfiles(sortAsListed)
         End Function
 
+        ' The schedule page's names (ProfileExists, ReadProfileList, the default profile).
+        Public Shared Function ProfileExists(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function ReadProfileList(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
+        ''' <summary>The default profile: the signed-in Windows account (domain\user), the page's default Run As.</summary>
+        Public Shared Function GetDefaultProfileName() As String
+            Return Environment.UserDomainName & "\" & Environment.UserName
+        End Function
+
+        ''' <summary>Whether the default profile is stored.</summary>
+        Public Shared Function IsDefaultProfileConfigured() As Boolean
+            Return IsProfileExists(GetDefaultProfileName())
+        End Function
+
     End Class
 
 End Namespace

@@ -1,7 +1,7 @@
 Namespace App.Export.Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class ScheduleSettingsPage
-    Inherits Wizard.WizardPageBase
+    Inherits Global.Wizard.WizardPageBase
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

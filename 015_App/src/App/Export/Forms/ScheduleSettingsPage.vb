@@ -11,19 +11,19 @@ Imports Scheduling
 
 Namespace App.Export.Forms
 Partial Public Class ScheduleSettingsPage
-    Implements Wizard.IWizardPage
+    Implements Global.Wizard.IWizardPage
 
 #Region "Declaration"
 
     Public ReadOnly Property SupportsCancel As Boolean _
-        Implements Wizard.IWizardPage.SupportsCancel
+        Implements Global.Wizard.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
     Public ReadOnly Property SupportsFinish As Boolean _
-        Implements Wizard.IWizardPage.SupportsFinish
+        Implements Global.Wizard.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only on the last page, where the navigator has no next view.
             Return Navigator.NextViewName = String.Empty
@@ -31,21 +31,21 @@ Partial Public Class ScheduleSettingsPage
     End Property
 
     Public ReadOnly Property SupportsBack As Boolean _
-        Implements Wizard.IWizardPage.SupportsBack
+        Implements Global.Wizard.IWizardPage.SupportsBack
         Get
             Return Not (Navigator.PreviousViewName = String.Empty)
         End Get
     End Property
 
     Public ReadOnly Property SupportsNext As Boolean _
-        Implements Wizard.IWizardPage.SupportsNext
+        Implements Global.Wizard.IWizardPage.SupportsNext
         Get
             Return Not (Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
     Public ReadOnly Property ValidateOnBack As Boolean _
-        Implements Wizard.IWizardPage.ValidateOnBack
+        Implements Global.Wizard.IWizardPage.ValidateOnBack
         Get
             Return False
         End Get
@@ -89,7 +89,7 @@ Partial Public Class ScheduleSettingsPage
 #Region "Form View"
 
     ''' <summary>Used when view gets controls focus</summary>
-    Public Sub PopulateFromTask() Implements Wizard.IWizardPage.UpdateDisplay
+    Public Sub PopulateFromTask() Implements Global.Wizard.IWizardPage.UpdateDisplay
 
         'Load TaskSetting data From Navigator if not loaded
 
@@ -178,7 +178,7 @@ Partial Public Class ScheduleSettingsPage
 
     End Sub
 
-    Public Function ValidateInput() As Boolean Implements Wizard.IWizardPage.ValidateView
+    Public Function ValidateInput() As Boolean Implements Global.Wizard.IWizardPage.ValidateView
 
         Dim objAppPaths As New AppPaths()
         Dim strCaption As String = "Scheduled Task"
@@ -1285,7 +1285,7 @@ Partial Public Class ScheduleSettingsPage
 
     End Sub
 
-    Private Sub Profilechanged()
+    Private Sub OnProfileChanged()
 
     End Sub
 

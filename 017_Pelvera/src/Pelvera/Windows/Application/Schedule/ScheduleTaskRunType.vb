@@ -35,6 +35,15 @@ Namespace Pelvera.Windows.Application.Schedule
         'The task will be started whenever the computer’s idle and waits for a given amount of time to start the task
         <XmlEnum()>
         RunOnIdle = 7
+        ' The same run types under the names of the list exporter's schedule page (015).
+        Daily = RunDaily
+        Weekly = RunWeekly
+        Monthly = RunMonthly
+        MonthlyDaysOfWeek = RunMonthlyDayOfWeek
+        OneTime = RunOnce
+        AtStartup = RunAtStartup
+        AtLogon = RunAtLogon
+        WhenIdle = RunOnIdle
     End Enum
 
 End Namespace

@@ -71,6 +71,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         FBA
         Holdingpen
         Sts
+        ' The schedule page (015) names the online provider, which the site page sets, spsShared.
+        spsShared = SharePointOnline
     End Enum
 
     Public Enum SPAuthenticationMode
