@@ -70,6 +70,14 @@ Namespace AppEnvironment
             Return Global.ExportHostModel.PathValidator.IsValid(taskName)
         End Function
 
+        Public Shared Function IsValidFolderName(ByVal folderName As String) As Boolean
+            Return Global.ExportHostModel.PathValidator.IsValid(folderName)
+        End Function
+
+        Public Shared Function GetDateFormat() As String
+            Return DateTimeFormat()
+        End Function
+
         ''' <summary>Whether the task being edited is to run at once (the schedule page's Run now option).</summary>
         Public Shared ReadOnly Property RunNow As Boolean
 

@@ -25,6 +25,15 @@ Partial Public Class WizardPageBase
     <Browsable(False)>
     Public Property ImageStream() As String
 
+    ''' <summary>The page's help topic as its designer stores it (015's folder page).</summary>
+    <Browsable(False)>
+    Public Property HelpString() As String
+
+    ''' <summary>Caption first, then the message: ShowControlError under the name 015's folder page calls.</summary>
+    Protected Sub ShowErr(ByVal targetControl As Control, ByVal caption As String, ByVal message As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon)
+        ShowControlError(targetControl, message, caption, buttons, icon)
+    End Sub
+
     ''' <summary>Marks the control with the page's error icon and shows the message (FormView.ShowErrorMessage).</summary>
     Protected Sub ShowWarning(ByVal targetControl As Control, ByVal message As String, Optional ByVal caption As String = "", Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Exclamation)
         ShowErrorMessage(targetControl, message, caption, buttons, icon)

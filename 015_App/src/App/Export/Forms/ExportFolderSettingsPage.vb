@@ -80,7 +80,7 @@ Partial Friend Class ExportFolderSettingsPage
     ' Called when the Macro builder is used to find the Macro to be assigned
     ' for Attachement Folder Name.
     Private Sub showAttachmentMacroBuilderDlgButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles showAttachmentMacroBuilderDlgButton.Click
-        Dim macroBuilder As usynL.MacroBuilderDialog = Nothing
+        Dim macroBuilder As MacroBuilderDialog = Nothing
         Dim userOverrides As System.Collections.Generic.Dictionary(Of String, String)
         Try
             userOverrides = New System.Collections.Generic.Dictionary(Of String, String)
@@ -101,7 +101,7 @@ Partial Friend Class ExportFolderSettingsPage
             userOverrides.Add(List.ConstFields.CREATION_DATE, MacroFormat.ExampleDate)
             userOverrides.Add(List.ConstFields.CREATION_DATE_TIME, MacroFormat.ExampleDateTime)
 
-            macroBuilder = New usynL.MacroBuilderDialog(Resources.DefineAttachmentFolderNaming, Me.AttachmentFolderNameMaskTextBox.Text, userOverrides)
+            macroBuilder = New MacroBuilderDialog(Resources.DefineAttachmentFolderNaming, Me.AttachmentFolderNameMaskTextBox.Text, userOverrides)
             macroBuilder.IncludeHeader = True
             macroBuilder.Text = Resources.AttachmentFolderTagTitleDefineToolText
             macroBuilder.AddHyphenBeforeMacroValue(FieldDelimiter.OpeningCurly, FieldDelimiter.ClosingCurly)
@@ -131,7 +131,7 @@ Partial Friend Class ExportFolderSettingsPage
     ' Called when the Macro builder is used to find the Macro to be assigned
     ' for Search Folder Name.
     Private Sub showSearchMacroBuilderDialogButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles showSearchMacroBuilderDialogButton.Click
-        Dim macroBuilder As usynL.MacroBuilderDialog = Nothing
+        Dim macroBuilder As MacroBuilderDialog = Nothing
         Dim userOverrides As System.Collections.Generic.Dictionary(Of String, String)
         Try
             userOverrides = New System.Collections.Generic.Dictionary(Of String, String)
@@ -149,7 +149,7 @@ Partial Friend Class ExportFolderSettingsPage
             userOverrides.Add(List.ConstFields.SECURITYROLE_DISPLAY, Environment.UserName)
             ' Unlike the attachment builder, the search text is trimmed before it reaches the
             ' dialog.
-            macroBuilder = New usynL.MacroBuilderDialog(Resources.DefineSearchFolderNaming, Me.SearchFolderNameTextBox.Text.Trim(), userOverrides)
+            macroBuilder = New MacroBuilderDialog(Resources.DefineSearchFolderNaming, Me.SearchFolderNameTextBox.Text.Trim(), userOverrides)
 
             With macroBuilder
                 .IncludeHeader = True

@@ -1,5 +1,5 @@
 ' The macro builder's members under the names that the list exporter's wizard pages (015) call: the
-' same file-name switch, column captions, brace style and result.
+' same file-name switch, column captions, brace style, banner and result.
 Namespace Pelvera.Windows.Application.UI
 Partial Public NotInheritable Class MacroBuilderDialog
 
@@ -21,6 +21,46 @@ Partial Public NotInheritable Class MacroBuilderDialog
     End Sub
 
     Public Function GetMacroString() As String
+        Return Result
+    End Function
+
+    ' The folder page's names (015 App.Export.Forms.ExportFolderSettingsPage).
+
+    ''' <summary>Whether the banner above the fields shows (the text given to the constructor).</summary>
+    Public Property IncludeHeader() As Boolean
+        Get
+            Return BannerLabel.Visible
+        End Get
+        Set(ByVal value As Boolean)
+            BannerLabel.Visible = value
+        End Set
+    End Property
+
+    ''' <summary>Encloses each inserted field in the delimiters: a curly pair is the FlowerBraces style.</summary>
+    Public Sub AddHyphenBeforeMacroValue(ByVal openingDelimiter As FieldDelimiter, ByVal closingDelimiter As FieldDelimiter)
+        If openingDelimiter = FieldDelimiter.OpeningCurly AndAlso closingDelimiter = FieldDelimiter.ClosingCurly Then
+            MacroBraceStyle = MacroFieldParenthesis.FlowerBraces
+        End If
+    End Sub
+
+    ''' <summary>The brace style (MacroBraceStyle); None keeps the delimiters given by AddHyphenBeforeMacroValue.</summary>
+    Public Property DisplayFieldParanthesis() As MacroFieldParenthesis
+        Get
+            Return MacroBraceStyle
+        End Get
+        Set(ByVal value As MacroFieldParenthesis)
+            If value <> MacroFieldParenthesis.None Then MacroBraceStyle = value
+        End Set
+    End Property
+
+    ''' <summary>The value the result takes while it is empty.</summary>
+    Public WriteOnly Property DefaultMacroValue() As String
+        Set(ByVal value As String)
+            If String.IsNullOrEmpty(Result) Then Result = value
+        End Set
+    End Property
+
+    Public Function GetFullMacroText() As String
         Return Result
     End Function
 

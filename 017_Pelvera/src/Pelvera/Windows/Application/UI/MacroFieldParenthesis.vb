@@ -11,6 +11,14 @@ Namespace Pelvera.Windows.Application.UI
         ' The styles that 039's task wizard pages ask for: a field in double braces or between exclamation marks.
         DoubleBrace
         Exclamation
+        ' 015's folder page: no style of its own, the field delimiters it gives stand (MacroBuilderDialog.AddHyphenBeforeMacroValue).
+        None
+    End Enum
+
+    ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
+    Public Enum FieldDelimiter
+        OpeningCurly
+        ClosingCurly
     End Enum
 
     Public Enum ProcessStartThreadUsage
