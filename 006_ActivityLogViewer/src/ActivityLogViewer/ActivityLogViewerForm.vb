@@ -235,12 +235,12 @@ Partial Public Class ActivityLogViewerForm
     Public Sub LoadActivityLogViewerDialog(ByVal controller As IActionHost, ByVal viewer As ILogViewer) Implements IActivityLogDialog.LoadActivityLogViewerDialog
         ' The dialog depends on the viewer's runtime type, and any other type opens nothing. The
         ' dialog is modal, with this form as owner.
-        If TypeOf (viewer) Is Legacy.__n5c18c908e969757c8e051eb0 Then
-            Dim dialog As New Dialogs.__n00e7a2d699411528d59feabd(controller, viewer)
+        If TypeOf (viewer) Is Legacy.LegacyLogViewer Then
+            Dim dialog As New SharePointConnection.ActivityLogDialog(controller, viewer)
             dialog.ShowDialog(Me)
             dialog = Nothing
-        ElseIf TypeOf (viewer) Is Loaders.xefZvZ Then
-            Dim dialog As New Filters.__n00e7a2d699411528d59feabd(controller, viewer)
+        ElseIf TypeOf (viewer) Is Loaders.LoaderLogViewer Then
+            Dim dialog As New SharePointConnection.ActivityLogDialog(controller, viewer)
             dialog.ShowDialog(Me)
             dialog = Nothing
         End If

@@ -4,7 +4,7 @@ Imports System.IO
 
 Namespace Core
 
-    Public Class AppSession
+    Partial Public Class AppSession
 
         Private Shared ReadOnly statusUpdatables As New List(Of Pelvera.Windows.Application.UI.IProcessStatusUpdatable)
         Private ReadOnly _history As New DataTable()
@@ -75,7 +75,7 @@ Namespace Core
     End Class
 
     ''' <summary>Grid helpers that are safe to call from a worker thread.</summary>
-    Public NotInheritable Class GridUpdateHelper
+    Partial Public NotInheritable Class GridUpdateHelper
         Private Sub New()
         End Sub
 
