@@ -128,4 +128,59 @@ Public Class ImporterRunTests
         Assert.NotEmpty(reported)
     End Sub
 
+    ''' <summary>
+    ''' Job 3's window: TaskProgressForm checks a saved task with live progress. StartTask asks for the account
+    ''' (the built LoginForm, answered as a user would), creates its runner (ValidationResultStore, 010's TaskRunner)
+    ''' and the shown form runs the check on its own thread, shows the runner's progress and closes itself. A check
+    ''' reads the task's items and writes nothing to the library.
+    ''' </summary>
+    <Fact>
+    Public Sub TaskProgressFormChecksATaskWithoutImportingIt()
+        Dim reports As String = Path.Combine(_root, "share", "Reports")
+        Directory.CreateDirectory(reports)
+        System.IO.File.WriteAllText(Path.Combine(reports, "summary.txt"), "the summary")
+        Dim task As New TaskSettings("", TaskTypeValue.DocumentMigration)
+        task.TaskName = TaskName
+        task.Site.URL = _siteUrl
+        task.Site.Authentication = SPAuthenticationMode.Windows
+        task.Site.DomainUserName = "TEST\admin"
+        Assert.True(task.Save(True))
+        System.IO.File.WriteAllLines(task.TaskSettingsCSVFile, New String() { _
+            StringResource.SourcePathColumnName & "," & StringResource.DestinationUrlColumnName, _
+            """" & reports & """,""" & _siteUrl & "/Shared Documents"""})
+
+        Using form As New SharePointConnection.TaskProgressForm(New ImportModel.ContentSource(TaskName, TaskTypeValue.DocumentMigration))
+            Dim answer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler answer.Tick, Sub()
+                                        For Each open As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms
+                                            Dim login As SharePointConnection.LoginForm = TryCast(open, SharePointConnection.LoginForm)
+                                            If login IsNot Nothing AndAlso login.Visible Then
+                                                answer.Stop()
+                                                login.UserName = "TEST\admin"
+                                                login.Controls.Find("txtPassword", True)(0).Text = "admin-pw"
+                                                CType(login.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+                                                Exit For
+                                            End If
+                                        Next
+                                    End Sub
+            answer.Start()
+            Assert.True(form.StartTask(TaskName, TaskTypeValue.DocumentMigration))
+            answer.Dispose()
+            Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+            Dim runner As TaskRunner = CType(GetType(SharePointConnection.TaskProgressForm).GetField("taskRunner", flags).GetValue(form), TaskRunner)
+            HandConnection(runner, _siteUrl & "/Shared Documents")
+            Assert.Equal(DialogResult.OK, form.ShowDialog())
+            Assert.Equal(Pelvera.DocKIT.RunTaskResult.CompletedSuccessfully, _
+                         CType(GetType(SharePointConnection.TaskProgressForm).GetField("m_checkSumresult", flags Or BindingFlags.Public).GetValue(form), Pelvera.DocKIT.RunTaskResult))
+            ' The runner's progress reached the form: its checking bar stands at the end of the run.
+            Assert.Equal(100, CType(form.Controls.Find("MigrationProgress", True)(0), ProgressBar).Value)
+        End Using
+        Using context As New ClientContext(_siteUrl)
+            Dim files As FileCollection = context.Web.GetFolderByServerRelativeUrl("/sites/importer/Shared Documents").Files
+            context.Load(files)
+            context.ExecuteQuery()
+            Assert.Equal(0, files.Count)
+        End Using
+    End Sub
+
 End Class
