@@ -97,6 +97,8 @@ Namespace Pelvera.SharePoint.Remoting
         PhoneCallMemo = 404
         PictureLibrary = 109
         ProjectTasks = 150
+        ' The name 039's item selection dialog (SelectItemsDialog) uses.
+        GanttTasks = ProjectTasks
         ReportLibrary = 433
         Resources = 402
         ExternalList = 600
@@ -342,6 +344,9 @@ Namespace Pelvera.SharePoint.Remoting
         Unknown = -1
         Foundation2010 = SharePoint2010
         SP2010ODB = 4
+        ' The names 039's item selection dialog (SelectItemsDialog) compares a web's family with.
+        webservicesMOSS2007 = SharePoint2007
+        webservicesMOSS2010 = SharePoint2010
         ' The short names the migrator engine (018) compares a server's family with.
         SP2007 = SharePoint2007
         SP2010 = SharePoint2010

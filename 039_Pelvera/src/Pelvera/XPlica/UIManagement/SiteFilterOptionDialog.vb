@@ -8,6 +8,9 @@ Imports Pelvera.XPlica.Exporting
 Imports Pelvera.XPlica.ServerInstallation
 Imports Pelvera.XPlica.Exporting.ProcessManagement
 Imports Pelvera.XPlica
+' The target web and its request manager under this dialog's names (032's SPWeb and HttpRequestManager).
+Imports Web = Pelvera.SharePoint.Remoting.SPWeb
+Imports RequestManager = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager
 
 Namespace Pelvera.XPlica.UIManagement
 

@@ -88,7 +88,11 @@ namespace Pelvera.XPlica.Exporting.Model
             AddAlways = 5,
             AddOnlyIfNoneExists = 6,
             CheckoutForUpdate = 7,
-            ReplaceAllFilesOnlyIfSourceNewerandSameType = 8
+            ReplaceAllFilesOnlyIfSourceNewerandSameType = 8,
+            // The names that 039's item selection page (ItemsExportView) uses.
+            CreateVersion = CreateNewVersion,
+            Replace = Overwrite,
+            Ignore = DontOverwrite
         }       
 
         public enum ExportVersionType

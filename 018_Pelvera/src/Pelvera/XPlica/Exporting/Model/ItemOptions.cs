@@ -37,7 +37,11 @@ namespace Pelvera.XPlica.Exporting.Model
             Begin = CreateNew,
             // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
-            CopyafterName = 4
+            CopyafterName = 4,
+            // The names that 039's item selection page (ItemsExportView) uses.
+            CreateVersion = CreateNewVersion,
+            Replace = Overwrite,
+            Ignore = Skip
         }
 
         public ItemOptions()

@@ -35,6 +35,8 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's task wizard pages use.
             DoesMigrateMasterPages = Migrate,
             DontMigrateMasterPages = DoNotMigrate,
+            // The name that 039's item selection dialog (SelectItemsDialog) uses.
+            Export = Migrate,
             // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             None = 2
@@ -59,6 +61,8 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's task wizard pages use.
             DoesMigrateThemes = Migrate,
             DontMigrateThemes = DoNotMigrate,
+            // The name that 039's item selection dialog (SelectItemsDialog) uses.
+            Export = Migrate,
             // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             None = 2

@@ -6,6 +6,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         Merge,
         Replace,
         // The structure the site template gives (039's SiteTraversalForm starts with it).
-        Template
+        Template,
+        // 039's site options dialog (SiteFilterOptionDialog) starts with the structure that exists at the destination.
+        Existing = Merge
     }
 }

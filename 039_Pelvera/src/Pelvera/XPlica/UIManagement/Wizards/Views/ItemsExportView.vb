@@ -874,13 +874,13 @@ Public Class ItemsExportView
                                 ' These are task-wide settings and are not stored on the row.
                                 If dlg.CreateNewVersion Then
                                     _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.CreateVersion
-                                    _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.CreateVersion
+                                    _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.CreateVersion
                                 End If
                                 If dlg.ExistingOption = Resources._Replace Then
-                                    _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.Replace
+                                    _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.Replace
                                     _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Replace
                                 ElseIf dlg.ExistingOption = Resources._Ignore Then
-                                    _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.Ignore
+                                    _taskSettings.FileOptions.Option = Exporting.Model.FileOptions.ExistingFileSettingsOptions.Ignore
                                     _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Ignore
                                 End If
                             End If

@@ -1,0 +1,34 @@
+' What the site options dialog (SiteFilterOptionDialog; ItemsExportView opens it also as SiteMigrationOptionDialog) reads
+' and no file declares: its process name and message texts are hidden class constants and string-table members, so
+' they are placeholders (each its own name); the page reads IsDontImportList, a choice this dialog does not offer, so
+' the lists are imported.
+
+Namespace Pelvera.XPlica.UIManagement
+
+    Partial Class SiteFilterOptionDialog
+
+        Private Const GETWEBTEMPLATES_TASK_SC_CREATION As String = "GETWEBTEMPLATES_TASK_SC_CREATION"
+
+        Private ReadOnly rm As New DialogResourceStrings()
+
+        Public ReadOnly Property IsDontImportList() As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+
+        ''' <summary>The dialog's string table (placeholders: each text is its own name).</summary>
+        Private NotInheritable Class DialogResourceStrings
+            Public Function GetStringSIR(ByVal name As String) As String
+                Return name
+            End Function
+        End Class
+
+    End Class
+
+    ''' <summary>Status texts (placeholders: each text is its own name).</summary>
+    Friend NotInheritable Class UIMessageConstants
+        Public Const CONNECTION_INPROGRESS_TARGET As String = "CONNECTION_INPROGRESS_TARGET"
+    End Class
+
+End Namespace
