@@ -121,7 +121,6 @@ Public Class TaskSettingsView
     End Sub
 
     Public Function DoesPageContainValidData() As Boolean
-        Dim taskOperator As New TaskManagerBase
         Dim dialogTitle As String = ADGlobal.gn
 
         ' Setting this forces the full save in Update on every validation, whether or not anything
@@ -163,7 +162,7 @@ Public Class TaskSettingsView
                 MessageBox.Show(Me, String.Format(ADGlobal.abl, ADGlobal.abm), dialogTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 txtExportTaskName.Select()
                 Return False
-            ElseIf taskOperator.IsTaskExists(txtExportTaskName.Text.Trim()) Then
+            ElseIf TaskManagerBase.IsTaskExists(txtExportTaskName.Text.Trim()) Then
                 MessageBox.Show(ADGlobal.abn + txtExportTaskName.Text.Trim + ADGlobal.cab, _
                        dialogTitle, _
                        MessageBoxButtons.OK, _

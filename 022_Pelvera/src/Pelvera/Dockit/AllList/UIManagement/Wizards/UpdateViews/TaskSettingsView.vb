@@ -201,7 +201,6 @@ Public Class TaskSettingsView
 
     Public Function DoesPageContainValidData() As Boolean
         Dim iReturn = False
-        Dim taskManager As New TaskManagerBase
         Dim strCaption = ad.gn
         Dim iScheduleTaskWeeklyFlag As Integer = -1
         Dim iScheduleTaskMonthlyFlag As Integer = -1
@@ -245,7 +244,7 @@ Public Class TaskSettingsView
                 txtExportTaskName.Select()
                 Return False
             End If
-            If taskManager.IsTaskExists(txtExportTaskName.Text.Trim()) = True Then
+            If TaskManagerBase.IsTaskExists(txtExportTaskName.Text.Trim()) = True Then
                 MessageBox.Show(ad.abn & txtExportTaskName.Text.Trim & ad.cab, strCaption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 txtExportTaskName.Select()
                 Return False
