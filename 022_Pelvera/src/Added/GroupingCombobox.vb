@@ -53,6 +53,27 @@ Namespace Pelvera.DMS.Controls
             MyBase.OnDrawItem(e)
         End Sub
 
+        ''' <summary>The item properties the column mapping page binds its lists to (UpdateViews.GroupingColumns).</summary>
+        Public Const DATAVALUE As String = "Value"
+        Public Const DataText As String = "Display"
+        Public Const GROUP As String = "Group"
+
+        ''' <summary>
+        ''' The library's own columns that the column mapping page preloads and maps by default (written from
+        ''' its callers; no file of the first commit holds them).
+        ''' </summary>
+        Public NotInheritable Class DefaultColumn
+            Public Const FILE_DIRECTORY_PATH As String = "File Directory Path"
+            Public Const FULL_PATH As String = "Full Path"
+            Public Const MODIFIED_ON As String = "Modified"
+            Public Const CREATED_ON As String = "Created"
+            Public Const MODIFIED_BY As String = "Modified By"
+            Public Const CREATED_BY As String = "Created By"
+            Public Const CONTENT_TYPE As String = "Content Type"
+            Public Const FOLDER_CONTENT_TYPE As String = "Folder Content Type"
+            Public Const SHARED_WITH As String = "Shared With"
+        End Class
+
     End Class
 
 End Namespace
