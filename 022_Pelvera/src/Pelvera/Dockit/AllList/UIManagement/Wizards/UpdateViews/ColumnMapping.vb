@@ -381,7 +381,7 @@ Public Class ColumnMapping
                     'Column will be of metadata file,file property or custom properties
                     If col.Display = String.Empty Then
                         m_TaskSettings.Metadata.FileContentType = Me.CboDocumentContentType.Text
-                        m_TaskSettings.Metadata.FileContentTypeOption = MetadataContentTypeOptions.empty
+                        m_TaskSettings.Metadata.FileContentTypeOption = MetadataContentTypeOptions.None
                     Else
                         m_TaskSettings.Metadata.FileContentType = col.Display
                         m_TaskSettings.Metadata.FileContentTypeOption = GetFolderContentType(col.Group)
@@ -443,15 +443,15 @@ Public Class ColumnMapping
         Dim result As String = SPECIFIC_VALUE
         Select Case folderCT
 
-            Case MetadataContentTypeOptions.[New]
+            Case MetadataContentTypeOptions.SpecificColumn
                 result = METADATA_FILE
-            Case MetadataContentTypeOptions.fileProperty
+            Case MetadataContentTypeOptions.Default
                 result = FILE_PROPERTIES
-            Case MetadataContentTypeOptions.func
+            Case MetadataContentTypeOptions.Function
                 result = USE_FUNCTION
-            Case MetadataContentTypeOptions.custom
+            Case MetadataContentTypeOptions.CustomProperties
                 result = CUSTOM_PROPERTIES
-            Case MetadataContentTypeOptions.empty
+            Case MetadataContentTypeOptions.None
 
         End Select
         Return result
@@ -463,18 +463,18 @@ Public Class ColumnMapping
     ''' Unknown names also give empty.
     ''' </summary>
     Private Function GetFolderContentType(ByVal folderCT As String) As MetadataContentTypeOptions
-        Dim result As MetadataContentTypeOptions = MetadataContentTypeOptions.empty
+        Dim result As MetadataContentTypeOptions = MetadataContentTypeOptions.None
         Select Case folderCT
             Case SPECIFIC_VALUE
-                result = MetadataContentTypeOptions.empty
+                result = MetadataContentTypeOptions.None
             Case METADATA_FILE
-                result = MetadataContentTypeOptions.[New]
+                result = MetadataContentTypeOptions.SpecificColumn
             Case FILE_PROPERTIES
-                result = MetadataContentTypeOptions.fileProperty
+                result = MetadataContentTypeOptions.Default
             Case USE_FUNCTION, FUNCTION_BUILDER
-                result = MetadataContentTypeOptions.func
+                result = MetadataContentTypeOptions.Function
             Case CUSTOM_PROPERTIES
-                result = MetadataContentTypeOptions.custom
+                result = MetadataContentTypeOptions.CustomProperties
 
         End Select
         Return result
@@ -487,7 +487,7 @@ Public Class ColumnMapping
     ''' </summary>
     Private Sub LoadContentType(ByVal groupname As MetadataContentTypeOptions, ByVal value As String, ByVal comboBox As GroupingCombobox)
         Try
-            If groupname <> MetadataContentTypeOptions.empty AndAlso groupname <> MetadataContentTypeOptions.specific Then
+            If groupname <> MetadataContentTypeOptions.None AndAlso groupname <> MetadataContentTypeOptions.specific Then
                         Dim result As IEnumerable(Of GroupingColumns) = (From filterCol In _columnCollection _
                                               Where filterCol.Group = GetFolderContentType(groupname) And filterCol.Display = value _
                                               Select filterCol).ToList()
@@ -1434,8 +1434,8 @@ Public Class ColumnMapping
             If column IsNot Nothing Then
                 If column.Group = String.Empty Then
                     If column.Display = String.Empty Then
-                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.empty
-                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.empty
+                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.None
+                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.None
                         _mappingSettings.MetadataSettings.FolderName = String.Empty
                         _mappingSettings.MetadataSettings.FileName = String.Empty
 
@@ -1447,42 +1447,42 @@ Public Class ColumnMapping
                     End If
                 Else
                     If column.Group = METADATA_FILE Then
-                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.[New]
+                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.SpecificColumn
                         _mappingSettings.MetadataSettings.FolderName = column.Display
-                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.[New]
+                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.SpecificColumn
                         _mappingSettings.MetadataSettings.FileName = column.Display
                     ElseIf column.Group = FILE_PROPERTIES Then
-                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.fileProperty
+                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.Default
                         _mappingSettings.MetadataSettings.FolderName = column.Display
-                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.fileProperty
+                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.Default
                         _mappingSettings.MetadataSettings.FileName = column.Display
 
                     ElseIf column.Group = CUSTOM_PROPERTIES Then
-                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.custom
+                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.CustomProperties
                         _mappingSettings.MetadataSettings.FolderName = column.Display
-                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.custom
+                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.CustomProperties
                         _mappingSettings.MetadataSettings.FileName = column.Display
 
                     ElseIf column.Group = USE_FUNCTION Then
-                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.func
+                        _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.Function
                         _mappingSettings.MetadataSettings.FolderName = column.Display
-                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.func
+                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.Function
                         _mappingSettings.MetadataSettings.FileName = column.Display
 
                     End If
                 End If
             Else
                 If String.IsNullOrEmpty(DirectCast(Me.ControlPanel.Controls(0), ComboBox).Text) Then
-                    _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.empty
-                    _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.empty
+                    _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.None
+                    _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.None
                     _mappingSettings.MetadataSettings.FolderName = String.Empty
                     _mappingSettings.MetadataSettings.FileName = String.Empty
 
                 Else
                     ' Typed text without a selection is stored with the custom option. Unlike
                     ' SaveColumns, saving a template does not add it to the favourites.
-                    _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.custom
-                    _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.custom
+                    _mappingSettings.MetadataSettings.FolderNameOption = MetadataNameOptions.CustomProperties
+                    _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.CustomProperties
 
                     _mappingSettings.MetadataSettings.FolderName = DirectCast(Me.ControlPanel.Controls(0), ComboBox).Text
                     _mappingSettings.MetadataSettings.FileName = DirectCast(Me.ControlPanel.Controls(0), ComboBox).Text
@@ -1662,7 +1662,7 @@ Public Class ColumnMapping
 
     ''' <summary>
     ''' selection picks the enum that prop is read as: 0 for name, 1 for date, 2 for user, 3 for
-    ''' content type, 4 for check-in comment. With selection 0, MetadataNameOptions.fileProperty
+    ''' content type, 4 for check-in comment. With selection 0, MetadataNameOptions.Default
     ''' gives "File Properties". An undefined value or another selection gives "None".
     ''' Enum.IsDefined throws when prop is neither that enum nor its underlying type, and the Catch
     ''' then leaves "None".
@@ -1674,71 +1674,71 @@ Public Class ColumnMapping
             If selection = 0 AndAlso [Enum].IsDefined(GetType(MetadataNameOptions), prop) Then
                 Select Case CInt(prop)
                     Case MetadataNameOptions.specific,
-                         MetadataNameOptions.empty
+                         MetadataNameOptions.None
                         result = SPECIFIC_VALUE
-                    Case MetadataNameOptions.[New]
+                    Case MetadataNameOptions.SpecificColumn
                         result = METADATA_FILE
-                    Case MetadataNameOptions.fileProperty
+                    Case MetadataNameOptions.Default
                         result = FILE_PROPERTIES
-                    Case MetadataNameOptions.custom
+                    Case MetadataNameOptions.CustomProperties
                         result = CUSTOM_PROPERTIES
-                    Case MetadataNameOptions.func
+                    Case MetadataNameOptions.Function
                         result = FUNCTION_BUILDER
                 End Select
             ElseIf selection = 1 AndAlso [Enum].IsDefined(GetType(MetadataSystemDateUpdateOptions), prop) Then
                 Select Case CInt(prop)
                     Case MetadataSystemDateUpdateOptions.specific,
-                         MetadataSystemDateUpdateOptions.empty
+                         MetadataSystemDateUpdateOptions.None
                         result = SPECIFIC_VALUE
-                    Case MetadataSystemDateUpdateOptions.[New]
+                    Case MetadataSystemDateUpdateOptions.SpecificColumn
                         result = METADATA_FILE
-                    Case MetadataSystemDateUpdateOptions.fileProperty
+                    Case MetadataSystemDateUpdateOptions.CurrentSystemDateTime
                         result = FILE_PROPERTIES
-                    Case MetadataSystemDateUpdateOptions.custom
+                    Case MetadataSystemDateUpdateOptions.CustomProperties
                         result = CUSTOM_PROPERTIES
-                    Case MetadataSystemDateUpdateOptions.func
+                    Case MetadataSystemDateUpdateOptions.Function
                         result = FUNCTION_BUILDER
                 End Select
             ElseIf selection = 2 AndAlso [Enum].IsDefined(GetType(MetadataSystemUserUpdateOptions), prop) Then
                 Select Case CInt(prop)
                     Case MetadataSystemUserUpdateOptions.specific,
-                         MetadataSystemUserUpdateOptions.empty
+                         MetadataSystemUserUpdateOptions.None
                         result = SPECIFIC_VALUE
-                    Case MetadataSystemUserUpdateOptions.[New]
+                    Case MetadataSystemUserUpdateOptions.SpecificColumn
                         result = METADATA_FILE
-                    Case MetadataSystemUserUpdateOptions.fileProperty
+                    Case MetadataSystemUserUpdateOptions.CurrentContributor
                         result = FILE_PROPERTIES
-                    Case MetadataSystemUserUpdateOptions.custom
+                    Case MetadataSystemUserUpdateOptions.CustomProperties
                         result = CUSTOM_PROPERTIES
-                    Case MetadataSystemUserUpdateOptions.func
+                    Case MetadataSystemUserUpdateOptions.Function
                         result = FUNCTION_BUILDER
                 End Select
             ElseIf selection = 3 AndAlso [Enum].IsDefined(GetType(MetadataContentTypeOptions), prop) Then
                 Select Case CInt(prop)
-                    Case MetadataContentTypeOptions.empty,
+                    Case MetadataContentTypeOptions.None,
                          MetadataContentTypeOptions.specific
                         result = SPECIFIC_VALUE
-                    Case MetadataContentTypeOptions.[New]
+                    Case MetadataContentTypeOptions.SpecificColumn
                         result = METADATA_FILE
-                    Case MetadataContentTypeOptions.fileProperty
+                    Case MetadataContentTypeOptions.Default
                         result = FILE_PROPERTIES
-                    Case MetadataContentTypeOptions.custom
+                    Case MetadataContentTypeOptions.CustomProperties
                         result = CUSTOM_PROPERTIES
-                    Case MetadataContentTypeOptions.func
+                    Case MetadataContentTypeOptions.Function
                         result = FUNCTION_BUILDER
                 End Select
             ElseIf selection = 4 AndAlso [Enum].IsDefined(GetType(MetadataCheckInCommentOptions), prop) Then
                 Select Case CInt(prop)
                     Case MetadataCheckInCommentOptions.specific,
-                         MetadataCheckInCommentOptions.empty
+                         MetadataCheckInCommentOptions.None
                         result = SPECIFIC_VALUE
-                    Case MetadataCheckInCommentOptions.[New]
+                    Case MetadataCheckInCommentOptions.SpecificColumn
                         result = METADATA_FILE
-                    Case MetadataCheckInCommentOptions.fileProperty
+                    Case MetadataCheckInCommentOptions.Default
                         result = FILE_PROPERTIES
-                    Case MetadataCheckInCommentOptions.custom
+                    Case MetadataCheckInCommentOptions.CustomProperties
                         result = CUSTOM_PROPERTIES
-                    Case MetadataCheckInCommentOptions.func
+                    Case MetadataCheckInCommentOptions.Function
                         result = FUNCTION_BUILDER
                 End Select
             Else
@@ -1919,7 +1919,7 @@ Public Class ColumnMapping
                 Try
                     If Not Me.columnMappingCombo.Items.Contains("Default2") Then
                         _mappingSettings = MappingSettings.CreateInstance("Default2", False)
-                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.fileProperty
+                        _mappingSettings.MetadataSettings.FileNameOption = MetadataNameOptions.Default
                         _mappingSettings.MetadataSettings.FileName = FileProperties.FileName
                         _mappingSettings.MetadataSettings.AlternateFolderName = ""
                         _mappingSettings.MetadataSettings.AlternateFileName = ""
