@@ -22,6 +22,13 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews
         Public Const FILE_TYPE_CSV As String = ".csv"
     End Module
 
+    ''' <summary>The update pages' context messages (LookupFileView): placeholders, their own names.</summary>
+    Public NotInheritable Class Messages
+        Public NotInheritable Class DefaultConstants
+            Public Const ContextMessage_UpdateMetadataColumnNotLoaded As String = "ContextMessage_UpdateMetadataColumnNotLoaded"
+        End Class
+    End Class
+
     ''' <summary>The columns of the extracted metadata table that are never offered as metadata (MappingLoadOption).</summary>
     Public NotInheritable Class DocumentTableFields
         Public Const UniqueDocumentId As String = "uniquedocumentid"

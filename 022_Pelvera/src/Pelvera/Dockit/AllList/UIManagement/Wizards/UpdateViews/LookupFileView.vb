@@ -63,7 +63,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews
             Get
                 ' Finish is offered on the last view, or on any view when the wizard object is not
                 ' new.
-                Return Navigator.NextViewName = String.Empty Or Not GetWizardObjectIsNewValue(Me.ParentForm)
+                Return Navigator.NextViewName = String.Empty Or Not TaskWizardManager.GetWizardObjectIsNewValue(Me.ParentForm)
             End Get
         End Property
 

@@ -289,9 +289,9 @@ Public Class MappingOptions
             End If
 
             If AllowFillinPanel.Visible Then
-                If _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.No Then
+                If _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.DoNotAddNewValues Then
                     DoNotAddNewValuesOption.Checked = True
-                ElseIf _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.Yes_Regardless Then
+                ElseIf _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.AddNewValuesRegardless Then
                     AddNewValuesRegardlessOption.Checked = True
                 Else
                     AddNewValuesOnlyFillInChoiceEnabled.Checked = True
@@ -462,11 +462,11 @@ Public Class MappingOptions
             ' The third option is also the fallback when neither of the others is checked,
             ' matching its designer default.
             If DoNotAddNewValuesOption.Checked Then
-                _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.No
+                _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.DoNotAddNewValues
             ElseIf AddNewValuesRegardlessOption.Checked Then
-                _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.Yes_Regardless
+                _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.AddNewValuesRegardless
             Else
-                _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.Yes_Only_if_in_Field_s_Choice_
+                _taskSettings.Metadata.AllowFillInSettings = FillInFieldAppendType.AddNewValuesOnlyFillInChoiceEnabled
             End If
 
         Catch ex As Exception
