@@ -720,12 +720,12 @@ Public Class ColumnMapping
     End Sub
     ''' <summary>
     ''' This returns an empty list when Lookup.Columns is Nothing. Otherwise it returns a new list
-    ''' holding Metadata.selectedColumns.
+    ''' holding Metadata.Columns.
     ''' </summary>
     Private Function RetriveMetadataColumns() As List(Of String)
         Dim metadataColumns As New List(Of String)
         If Me.m_TaskSettings.Lookup.Columns IsNot Nothing Then
-            metadataColumns.AddRange(Me.m_TaskSettings.Metadata.selectedColumns.Select(Function(e As String) e).ToArray)
+            metadataColumns.AddRange(Me.m_TaskSettings.Metadata.Columns.Select(Function(e As String) e).ToArray)
         End If
 
         Return metadataColumns
@@ -923,7 +923,7 @@ Public Class ColumnMapping
                 isdefaultColumn = IIf(de.Target.Equals(FileProperties.FileName, StringComparison.InvariantCultureIgnoreCase) Or de.Target.Equals(GroupingCombobox.DefaultColumn.FILE_DIRECTORY_PATH, StringComparison.InvariantCultureIgnoreCase) Or de.Target.Equals(GroupingCombobox.DefaultColumn.MODIFIED_ON, StringComparison.InvariantCultureIgnoreCase) Or de.Target.Equals(GroupingCombobox.DefaultColumn.FULL_PATH, StringComparison.InvariantCultureIgnoreCase) Or de.Target.Equals(GroupingCombobox.DefaultColumn.CREATED_ON, StringComparison.InvariantCultureIgnoreCase) Or de.Target.Equals(GroupingCombobox.DefaultColumn.MODIFIED_BY, StringComparison.InvariantCultureIgnoreCase) Or de.Target.Equals(GroupingCombobox.DefaultColumn.CREATED_BY, StringComparison.InvariantCultureIgnoreCase) Or de.Target.Equals(GroupingCombobox.DefaultColumn.SHARED_WITH, StringComparison.InvariantCultureIgnoreCase), True, False)
 
                 If String.Equals(de.Type, METADATA_FILE, StringComparison.InvariantCultureIgnoreCase) Then
-                    If m_TaskSettings.Metadata.selectedColumns.Contains(de.Source) Then
+                    If m_TaskSettings.Metadata.Columns.Contains(de.Source) Then
                         AssignColumnMappingValue(de.Target, de.Source, de.Default, de.Type, isdefaultColumn)
                     End If
                 Else
@@ -1115,8 +1115,8 @@ Public Class ColumnMapping
     ''' name, so "Project" maps to "Project".
     ''' </summary>
     Private Sub PopulateSelectedColumns()
-        If Me.m_TaskSettings.Metadata.selectedColumns IsNot Nothing Then
-            For Each objectcolumn As String In Me.m_TaskSettings.Metadata.selectedColumns
+        If Me.m_TaskSettings.Metadata.Columns IsNot Nothing Then
+            For Each objectcolumn As String In Me.m_TaskSettings.Metadata.Columns
                 Try
                     Dim isdefaultColumn As Boolean
                     isdefaultColumn = IIf(objectcolumn.Equals(FileProperties.FileName, StringComparison.InvariantCultureIgnoreCase) Or objectcolumn.Equals(GroupingCombobox.DefaultColumn.FILE_DIRECTORY_PATH, StringComparison.InvariantCultureIgnoreCase) Or objectcolumn.Equals(GroupingCombobox.DefaultColumn.FULL_PATH, StringComparison.InvariantCultureIgnoreCase) Or objectcolumn.Equals(GroupingCombobox.DefaultColumn.MODIFIED_ON, StringComparison.InvariantCultureIgnoreCase) Or objectcolumn.Equals(GroupingCombobox.DefaultColumn.CREATED_ON, StringComparison.InvariantCultureIgnoreCase) Or objectcolumn.Equals(GroupingCombobox.DefaultColumn.CONTENT_TYPE, StringComparison.InvariantCultureIgnoreCase) Or objectcolumn.Equals(GroupingCombobox.DefaultColumn.FOLDER_CONTENT_TYPE, StringComparison.InvariantCultureIgnoreCase) Or objectcolumn.Equals(GroupingCombobox.DefaultColumn.MODIFIED_BY, StringComparison.InvariantCultureIgnoreCase) Or objectcolumn.Equals(GroupingCombobox.DefaultColumn.CREATED_BY, StringComparison.InvariantCultureIgnoreCase) Or objectcolumn.Equals(GroupingCombobox.DefaultColumn.SHARED_WITH, StringComparison.InvariantCultureIgnoreCase), True, False)

@@ -114,14 +114,14 @@ Public Class MappingLoadOption
         Try
             _isnew = CType(Me.ParentForm, LibraryTaskWizard).WizardBaseObject.IsNewTask
 
-            If _taskSettings.Metadata.selectedColumns.Count >= 0 And Not _isnew Then
+            If _taskSettings.Metadata.Columns.Count >= 0 And Not _isnew Then
                 ' Count is never negative, so only _isnew decides this. For an existing task,
                 ' clearing Select All with selectAllByCode False runs the handler, which unchecks
                 ' every column. The loop below then checks just the saved ones.
                 chkSelectAll.Checked = False
             End If
 
-            For Each s As String In _taskSettings.Metadata.selectedColumns
+            For Each s As String In _taskSettings.Metadata.Columns
                 Try
                     Dim i As Integer = LBColumns.Items.IndexOf(s)
                     If Not i.Equals(-1) Then
@@ -203,9 +203,9 @@ Public Class MappingLoadOption
     ''' </summary>
     Private Sub SaveSelectedColumns()
         Try
-            _taskSettings.Metadata.selectedColumns.Clear()
+            _taskSettings.Metadata.Columns.Clear()
             For Each s As String In LBColumns.CheckedItems
-                _taskSettings.Metadata.selectedColumns.Add(s)
+                _taskSettings.Metadata.Columns.Add(s)
             Next
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, "SaveSelectedColumns", ex.Message)
@@ -416,17 +416,17 @@ Public Class MappingLoadOption
 
             ' Action types not listed here keep the designer layout, where all four panels are
             ' visible.
-            If _taskSettings.ActionType = Model.Base.BaseActionType.Update_ Then
+            If _taskSettings.ActionType = Global.Pelvera.DocKIT.AllList.BaseActionType.Update Then
                 DateTimePanel.Visible = True
                 AttachmentPanel.Visible = True
                 ReferencePanel.Visible = True
                 ActionPanel.Visible = False
-            ElseIf _taskSettings.ActionType = Model.Base.BaseActionType.CheckIn Then
+            ElseIf _taskSettings.ActionType = Global.Pelvera.DocKIT.AllList.BaseActionType.CheckIn Then
                 DateTimePanel.Visible = False
                 AttachmentPanel.Visible = False
                 ReferencePanel.Visible = False
                 ActionPanel.Visible = True
-            ElseIf _taskSettings.ActionType = Model.Base.BaseActionType.Mixed_ Then
+            ElseIf _taskSettings.ActionType = Global.Pelvera.DocKIT.AllList.BaseActionType.Mixed Then
                 DateTimePanel.Visible = True
                 AttachmentPanel.Visible = True
                 ReferencePanel.Visible = True
@@ -490,13 +490,13 @@ Public Class MappingLoadOption
         ' Index 0 is "None". A reference column is required for every action type except Update_.
         ' The action check runs only if the reference check passed, so Mixed_ reports a missing
         ' reference before a missing action.
-        If Not (_taskSettings.ActionType = Model.Base.BaseActionType.Update_) And _
+        If Not (_taskSettings.ActionType = Global.Pelvera.DocKIT.AllList.BaseActionType.Update) And _
            ReferenceComboBox.SelectedIndex = 0 Then
 
             Me.ShowErrorMessage(ReferenceComboBox, "This is used to identify your item in Dockit ALLList.")
             Return False
 
-        ElseIf _taskSettings.ActionType = Model.Base.BaseActionType.Mixed_ And _
+        ElseIf _taskSettings.ActionType = Global.Pelvera.DocKIT.AllList.BaseActionType.Mixed And _
                 ActionComboBox.SelectedIndex = 0 Then
 
             Me.ShowErrorMessage(ActionComboBox, "You must ensure that you have defined a valid Action column from your lookup data file to use this task type.", "")
@@ -559,7 +559,7 @@ Public Class MappingLoadOption
             If ActionPanel.Visible Then
                 _taskSettings.Metadata.StandardActionOption = False
                 _taskSettings.Metadata.MixedActionOption = True
-                _taskSettings.Metadata.ItemAction = Model.ItemActionOptions.None_
+                _taskSettings.Metadata.ItemAction = Model.ItemActionOptions.None
                 _taskSettings.Metadata.ActionColumn = ActionComboBox.Text
             Else
                 ' Both panels hidden is saved as a standard action with every item checked in.
@@ -720,9 +720,9 @@ Public Class MappingLoadOption
         Dim ManifestContent As String = Nothing
         Try
 
-            If _taskSettings.ActionType = Model.Base.BaseActionType.Update_ Then
+            If _taskSettings.ActionType = Global.Pelvera.DocKIT.AllList.BaseActionType.Update Then
                 ManifestStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("Pelvera.Dockit.AllList.UpdateTaskSample.csv")
-            ElseIf _taskSettings.ActionType = Model.Base.BaseActionType.Mixed_ Then
+            ElseIf _taskSettings.ActionType = Global.Pelvera.DocKIT.AllList.BaseActionType.Mixed Then
                 ManifestStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("Pelvera.Dockit.AllList.MixedTaskSample.csv")
             Else
                 ' Every action type other than Update_ gets the mixed sample.
@@ -772,9 +772,9 @@ Public Class MappingLoadOption
         Dim taskWriter As BinaryWriter = Nothing
         Try
 
-            If _taskSettings.ActionType = Model.Base.BaseActionType.Update_ Then
+            If _taskSettings.ActionType = Global.Pelvera.DocKIT.AllList.BaseActionType.Update Then
                 manifestStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("Pelvera.Dockit.AllList.UpdateTaskSample.xls")
-            ElseIf _taskSettings.ActionType = Model.Base.BaseActionType.Mixed_ Then
+            ElseIf _taskSettings.ActionType = Global.Pelvera.DocKIT.AllList.BaseActionType.Mixed Then
                 manifestStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("Pelvera.Dockit.AllList.MixedTaskSample.xls")
             Else
                 manifestStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("Pelvera.Dockit.AllList.MixedTaskSample.xls")
