@@ -155,7 +155,7 @@ Public Class UrlSelectionView
             GridView.LockWindowUpdate(IntPtr.Zero)
             Me.Refresh()
 
-            Dim WizardObject As WizardBase = CType(Me.ParentForm, QuickUpdateTaskWizard).WizardBaseObject
+            Dim WizardObject As TaskWizardManager = CType(Me.ParentForm, QuickUpdateTaskWizard).WizardBaseObject
 
             _isNew = WizardObject.IsNewTask
 
@@ -335,7 +335,7 @@ Public Class UrlSelectionView
                     If Not Directory.Exists(TaskManager.TempFolderPath) Then
                         Directory.CreateDirectory(TaskManager.TempFolderPath)
                     End If
-                    _requestManager.TempDownloadPath = TaskManager.TempFolderPath
+                    _requestManager.LocalTempStoragePath = TaskManager.TempFolderPath
                     _requestManager.UseCSOMApi = _taskSettings.DestinationSite.UseCsomApi
                     If _provider = 1 Then
                         Call Pelvera.Dockit.UIManagement.Dialogs.WebSsoDashboardDialog.LaunchAssistant()
@@ -345,7 +345,7 @@ Public Class UrlSelectionView
 
                     _taskSettings.DestinationSite.URL = _web.ServerRelativeUrl
 
-                    If _web.Version.VersionFamily <> SPVersionFamily.Undefined Then
+                    If _web.Version.VersionFamily <> SPVersionFamily.Unknown Then
                         _hasDocKITServices = SPFeatureVerifier.VerifyDockitServicesExistence(_web.ServerRelativeUrl, _requestManager, _web.Version)
                         CType(Me.Navigator, ITaskContext).HasDocKITServices = _hasDocKITServices
                     End If
@@ -356,7 +356,7 @@ Public Class UrlSelectionView
                     processStatusUpdater.OnProcessStatusUpdate(ad.vn() & _webUrl & ad.vo())
                     GetRemoteObject()
             End Select
-        Catch exception As RemoteRequestException
+        Catch exception As SharePointRemotingException
             If (exception.InnerException IsNot Nothing) Then
                 If (TypeOf exception.InnerException Is SoapException) Then
                     Dim soapException = CType(exception.InnerException, SoapException)
@@ -389,9 +389,9 @@ Public Class UrlSelectionView
         If _selectItemsDialog.ObjectType = 0 Then
             If _web IsNot Nothing Then
                 If String.IsNullOrEmpty(_taskSettings.TaskName) Then
-                    _remoteObject = _web.GetDestinationObject(_webUrl, _objectType)
+                    _remoteObject = _web.GetObjectFromUrl(_webUrl, _objectType)
                 Else
-                    _remoteObject = _web.GetDestinationObject(_taskSettings.DestinationSite.TargetLibraryUrl, _objectType)
+                    _remoteObject = _web.GetObjectFromUrl(_taskSettings.DestinationSite.TargetLibraryUrl, _objectType)
                 End If
                 If _selectItemsDialog IsNot Nothing Then
                     _selectItemsDialog.ObjectType = _objectType
@@ -405,7 +405,7 @@ Public Class UrlSelectionView
         End If
 
         'Sets the Destination SPList List and Library SPList object.
-        If _objectType = RemoteObjectType.ListLibrary Then '= 2
+        If _objectType = RemoteObjectType.List Then
             _destinationList = CType(_remoteObject, ISPList)
         End If
     End Sub
