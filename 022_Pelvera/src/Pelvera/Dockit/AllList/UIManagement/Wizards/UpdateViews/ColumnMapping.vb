@@ -239,11 +239,11 @@ Public Class ColumnMapping
         MyBase.Load()
         Try
             Application.EnableVisualStyles()
-            Me.m_TaskSettings = DirectCast(Me.Navigator, Pelvera.DMS.ITaskContext).TaskSettings
+            Me.m_TaskSettings = DirectCast(Me.Navigator, ITaskContext).TaskSettings
             _isnew = DirectCast(Me.ParentForm, Pelvera.DMS.AllList.LibraryTaskWizard).WizardBaseObject.IsNewTask
             ' Handlers ignore control changes while this is False; Finally sets it back to True.
             _OffWindowUpdate = False
-            _columnmanager = ColumnManagerSettings.CreateInstance
+            _columnmanager = ColumnManagerSettings.LoadOrCreate()
             _MetadataColumns.Clear()
             _MetadataColumns.AddRange(RetriveMetadataColumns)
             _favouriteColumns.Clear()
@@ -313,7 +313,7 @@ Public Class ColumnMapping
         ' InvariantCulture comparer is case-sensitive, so "Dept" is still appended when "dept" is
         ' already stored. Empty names are never appended.
         Dim validFilePropColumns = From fileCol In _favouriteColumns _
-                                      Where Not _columnmanager.ColumnManager.FilePropertyColumns.Contains(fileCol, StringComparer.InvariantCulture) And Not String.IsNullOrEmpty(fileCol) _
+                                      Where Not _columnmanager.ColumnManager.Columns.Contains(fileCol, StringComparer.InvariantCulture) And Not String.IsNullOrEmpty(fileCol) _
                                       Select fileCol
 
         Return validFilePropColumns
@@ -325,7 +325,7 @@ Public Class ColumnMapping
         Try
             'Global task settings entries
             Me.m_TaskSettings.Lookup.MappingOption = 1
-            Me.m_TaskSettings.Lookup.MetadataOption = MetadataOptions.updatecolumns
+            Me.m_TaskSettings.Lookup.MetadataOption = MetadataOptions.ColumnMapping
 
             Dim ColumnMappingTemplateName As String = String.Empty
             ' The template name recorded is whatever the template combo currently shows.
@@ -347,7 +347,7 @@ Public Class ColumnMapping
                 MappingSave()
 
                 'append valid favourties to the property collection
-                _columnmanager.ColumnManager.FilePropertyColumns.AddRange(CollectValidFavourites)
+                _columnmanager.ColumnManager.Columns.AddRange(CollectValidFavourites)
                 'save favourites
                 _columnmanager.Save()
 
@@ -739,7 +739,7 @@ Public Class ColumnMapping
     Private Function RetriveFavouriteColumns() As List(Of String)
         Dim favouriteColumns As New List(Of String)
         If _columnmanager IsNot Nothing Then
-            favouriteColumns.AddRange(_columnmanager.ColumnManager.FilePropertyColumns)
+            favouriteColumns.AddRange(_columnmanager.ColumnManager.Columns)
         End If
 
         Return favouriteColumns
@@ -1649,7 +1649,7 @@ Public Class ColumnMapping
         Dim isDefaultColFromCollection = (From fileCol In _favouriteColumns _
                                         Where fileCol.Equals(favcolumnName, System.StringComparison.InvariantCultureIgnoreCase) _
                                         Select fileCol).Count() = 0
-        Dim isFromUserColFromCollection = (From userCol In _columnmanager.ColumnManager.FilePropertyColumns _
+        Dim isFromUserColFromCollection = (From userCol In _columnmanager.ColumnManager.Columns _
                                           Where userCol.Equals(favcolumnName, System.StringComparison.InvariantCultureIgnoreCase) _
                                           Select userCol).Count() = 0
         Dim isFromFilePropertes = (From fileProperty In Me._FileProperties _
