@@ -142,7 +142,7 @@ Public Class TaskSettingsView
         InteractivePanel.Visible = True
         InteractiveAuthenticationCombobox.SelectedIndex = CInt(_taskSettings.DestinationSite.Authentication)
 
-        If _taskSettings.DestinationSite.UserContextType = SiteCredentialType.NetworkService Then
+        If _taskSettings.DestinationSite.UserContextType = SiteCredentialType.LoggedinUser Then
             InteractivePictureBox.Visible = False
             InteractivePictureBox.Tag = String.Empty
             ' For the current Windows account, the combo text is set directly because it need not
@@ -175,7 +175,7 @@ Public Class TaskSettingsView
         LoadProfiles(True)
         AuthenticationComboBox.SelectedIndex = CInt(_taskSettings.DestinationSite.Authentication)
 
-        If _taskSettings.DestinationSite.UserContextType = SiteCredentialType.NetworkService Then
+        If _taskSettings.DestinationSite.UserContextType = SiteCredentialType.LoggedinUser Then
             ProfileList.Text = String.Join(ad.xk, Environment.UserDomainName, Environment.UserName)
             SchedulePasswordTextBox.Text = ad.xc
             SchedulePasswordTextBox.Tag = ad.xd
@@ -334,11 +334,11 @@ Public Class TaskSettingsView
                 ' methods put in the password box, means running under that account without a
                 ' stored profile.
                 If String.Equals(ProfileList.Text, String.Join(ad.xk, Environment.UserDomainName, Environment.UserName), StringComparison.InvariantCultureIgnoreCase) AndAlso String.Compare(ad.xc, SchedulePasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0 Then
-                    _taskSettings.DestinationSite.UserContextType = SiteCredentialType.NetworkService
+                    _taskSettings.DestinationSite.UserContextType = SiteCredentialType.LoggedinUser
                     _taskSettings.DestinationSite.UserContextName = String.Join(ad.xk, Environment.UserDomainName, Environment.UserName)
                     _taskSettings.DestinationSite.SaveCredential = False
                 Else
-                    _taskSettings.DestinationSite.UserContextType = SiteCredentialType.Profile
+                    _taskSettings.DestinationSite.UserContextType = SiteCredentialType.ContextName
                     _taskSettings.DestinationSite.UserContextName = ProfileList.Text
                     _taskSettings.DestinationSite.SaveCredential = True
 
@@ -375,11 +375,11 @@ Public Class TaskSettingsView
                 ' they were.
                 If _taskSettings.TaskType <> ad.byd Then
                     If String.Equals(InteractiveProfileList.Text, String.Join(ad.xk, Environment.UserDomainName, Environment.UserName), StringComparison.InvariantCultureIgnoreCase) AndAlso String.Compare(ad.xc, PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0 Then
-                        _taskSettings.DestinationSite.UserContextType = SiteCredentialType.NetworkService
+                        _taskSettings.DestinationSite.UserContextType = SiteCredentialType.LoggedinUser
                         _taskSettings.DestinationSite.UserContextName = String.Join(ad.xk, Environment.UserDomainName, Environment.UserName)
                         _taskSettings.DestinationSite.SaveCredential = False
                     Else
-                        _taskSettings.DestinationSite.UserContextType = SiteCredentialType.Profile
+                        _taskSettings.DestinationSite.UserContextType = SiteCredentialType.ContextName
                         _taskSettings.DestinationSite.UserContextName = InteractiveProfileList.Text
 
                         Dim profileName As String = InteractiveProfileList.Text
