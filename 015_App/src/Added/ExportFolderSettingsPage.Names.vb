@@ -100,6 +100,10 @@ Namespace AppEnvironment
         Public Shared Sub SetActiveHandle(ByVal windowHandle As IntPtr)
             AppCore.NativeMethods.SetThreadExecutionState(windowHandle)
         End Sub
+        ''' <summary>The same lock under the name the file options page calls (ExportOptionsPage).</summary>
+        Public Shared Sub InhibitRedraw(ByVal windowHandle As IntPtr)
+            SetActiveHandle(windowHandle)
+        End Sub
     End Class
 
 End Namespace

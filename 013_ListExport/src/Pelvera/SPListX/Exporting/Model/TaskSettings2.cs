@@ -215,7 +215,13 @@ namespace Pelvera.SPListX.Exporting.Model
             RangeBasedOnMinorVersion = MajorVersions,
             CurrentVersionOnly = LatestVersion,
             OnlyLatestVersion = LatestVersion,
-            ExportLatestVersion = LatestVersion
+            ExportLatestVersion = LatestVersion,
+            // 015's file options page (App/Export/Forms/ExportOptionsPage): its version range, and three types it
+            // passes over; those have no meaning in this model, so each is a value of its own that no setting takes.
+            Range = SpecificVersions,
+            CustomFolderName = 6,
+            Custom = 7,
+            Manual = 8
         }
     }
 
