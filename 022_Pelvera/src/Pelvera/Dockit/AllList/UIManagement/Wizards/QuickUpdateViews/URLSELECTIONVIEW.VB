@@ -30,8 +30,8 @@ Public Class UrlSelectionView
     Private _connectResult As Boolean = False
     Private _updateView As DataView = Nothing
     Private _deleteView As DataView = Nothing
-    Private _sourceWeb As IWeb
-    Private _destinationWeb As IWeb
+    Private _sourceWeb As DocKitWeb
+    Private _destinationWeb As DocKitWeb
     Private _isPasswordGiven As Boolean = True
     Private _isNew As Boolean = False
     Private _provider As StsProvider
@@ -110,7 +110,7 @@ Public Class UrlSelectionView
     Private _selectItemsDialog As New SelectItemsDialog
     Private WithEvents processStatusUpdater As New ProcessStatusUpdater(False)
 
-    Dim _web As IWeb
+    Dim _web As DocKitWeb
 
     Public ReadOnly Property UserName() As String
         Get
@@ -130,7 +130,7 @@ Public Class UrlSelectionView
         End Get
     End Property
 
-    Public ReadOnly Property Web() As IWeb
+    Public ReadOnly Property Web() As DocKitWeb
         Get
             Return _web
         End Get
