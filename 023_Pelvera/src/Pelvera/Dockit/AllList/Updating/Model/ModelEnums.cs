@@ -35,7 +35,9 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         MoveItem,
         CopyItem,
         Moved,
-        Resubmit
+        Resubmit,
+        // 022's mapping load page (MappingLoadOption): a standard action with every item checked in.
+        CheckInAll
     }
 
     public enum FailSafeActionType
