@@ -42,3 +42,19 @@ Namespace AppHost
     End Class
 
 End Namespace
+
+' The template name check of the template name dialog (ActivityLogExport.TemplateNameDialog).
+Namespace AppHost
+
+    Partial Public NotInheritable Class AccountSettingsStore
+
+        ''' <summary>Whether a new template may take this name though a template of that name was deleted before.
+        ''' Deleting a template (MappingSettings.DeleteTemplate) removes its file and keeps no record of the name, so every
+        ''' name that no saved template holds (checked before this) may be reused.</summary>
+        Public Shared Function IsTemplateNameReusable(ByVal templateName As String) As Boolean
+            Return True
+        End Function
+
+    End Class
+
+End Namespace

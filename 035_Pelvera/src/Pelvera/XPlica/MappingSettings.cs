@@ -9,7 +9,7 @@ namespace Pelvera.XPlica
 {
     [Serializable]
     [XmlType("MappingSettings", Namespace = "http://schemas.pelvera.example/xplica2010/mappingsettings")]
-    public class MappingSettings : MappingBase
+    public partial class MappingSettings : MappingBase
     {
         [XmlIgnore]
         public MappingColumns MappingColumns = new MappingColumns();
