@@ -48,6 +48,8 @@ Namespace Pelvera.Windows.Application.UI
         SingleThreadUsage
         ' 039's item options page: a new thread, like every value but ReuseExistingThreadAlways.
         UseSeparateThread = CreateNewThreadEverytime
+        ' 027's SourceBrowserForm runs its folder scans as a long process on a thread of their own.
+        IsLongProcess = CreateNewThreadEverytime
         ' 039's item selection page (ItemsExportView): a new thread.
         BackgroundWorker = CreateNewThreadEverytime
     End Enum

@@ -728,6 +728,8 @@ Namespace Pelvera.Windows.Application.Utility
             SHARES_VISIBLE_HIDDEN = 5
             SHARES_VISIBLE_HIDDEN_ADMIN = 6
             SHARES_VISIBLE_HIDDEN_ADMIN_SPECIAL = 7
+            ' 027's SourceBrowserForm lists a server's disk shares so (the visible ones, as 005's ShareDisk).
+            Disk = SHARES_VISIBLE
         End Enum
         ''' <summary>
         ''' This will return list of domains available in the network.
