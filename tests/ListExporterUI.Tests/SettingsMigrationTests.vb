@@ -23,6 +23,7 @@ Public Class SettingsMigrationTests
         File.WriteAllText(Path.Combine(oldFolder, "Favorites.xml"), "<FavoriteSettings />")
         File.WriteAllText(Path.Combine(oldFolder, "Tasks", "task.xml"), "<TaskSettings />")
         Dim previousPath As String = ConfigHelpers.StoreSettings.Current.CommonUserDataPath
+        Dim previousDirectory As String = Environment.CurrentDirectory
         Try
             Dim migrate As [Delegate] = CType(GetType(SettingsMigration.SettingsMigrator).GetField("settingsMigrationHandler", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), [Delegate])
             Dim answered As Boolean = False
@@ -57,6 +58,8 @@ Public Class SettingsMigrationTests
             ' Copy leaves the older folder as it was.
             Assert.True(File.Exists(Path.Combine(oldFolder, "Favorites.xml")))
         Finally
+            ' The migrator moves the current directory into the new data folder, which goes away here.
+            Environment.CurrentDirectory = previousDirectory
             ConfigHelpers.StoreSettings.Current.CommonUserDataPath = previousPath
             ConfigHelpers.AppDataPaths.Reload()
             ' The migration points the error log at the new folder's log folder; it goes away here.

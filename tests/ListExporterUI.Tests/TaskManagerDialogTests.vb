@@ -1,5 +1,8 @@
 Imports System.IO
 
+' Both classes point the one error log at the same file; run them one after the other.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' The list-exporter task manager (008 App.TaskTree.MainForm, the start's "tasks" window) and the
 ' dialogs of 015 that its commands open, behind the window's licence check (the window is built,
 ' not shown).
