@@ -35,7 +35,7 @@ Public Class ProcessStatusReporter
     End Sub
 
     ''' <summary>Shows or hides the dialog's progress bar.</summary>
-    Public Sub UpdateStatus(ByVal showProgress As Boolean)
+    Public Overloads Sub UpdateStatus(ByVal showProgress As Boolean)
         ProgressVisible = showProgress
     End Sub
 

@@ -143,8 +143,8 @@ Partial Public Class ItemImportForm
 
     Private Sub HandleSourceTreeAfterSelect(ByVal c As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles SourceTreeView.AfterSelect
         If _taskSettings.GetObjectType() = StringTable.DecodeAlternateObjectTypeName() Then
-            ' DirectCast throws unless every node in SourceTreeView is a SourceTreeNode.
-            Dim selectedFolder As ExportItems.SourceTreeNode = DirectCast(e.Node, ExportItems.SourceTreeNode)
+            ' DirectCast throws unless every node in SourceTreeView is an SPTreeNode.
+            Dim selectedFolder As SPTreeNode = DirectCast(e.Node, SPTreeNode)
             If ((Not selectedFolder Is Nothing) And Not String.IsNullOrEmpty(selectedFolder.URL)) Then
 
                 SourcePathTextBox.Text = selectedFolder.URL
@@ -177,7 +177,7 @@ Partial Public Class ItemImportForm
 
     End Sub
     Private Sub UpdateNavigationButtons()
-        Dim selectedFolder As ExportItems.SourceTreeNode = DirectCast(SourceTreeView.SelectedNode, ExportItems.SourceTreeNode)
+        Dim selectedFolder As SPTreeNode = DirectCast(SourceTreeView.SelectedNode, SPTreeNode)
         If (Not selectedFolder Is Nothing) Then
             ' The level and view options apply only to List and Web nodes. With no selection they
             ' keep their previous state.
@@ -412,7 +412,7 @@ Partial Public Class ItemImportForm
         ' The checks run in order: tree focus with a node type below ListItem, then list focus
         ' with nothing selected in either list, then an empty destination. The first check depends
         ' on the declared order of SPTreeNodeType.
-        If _isCancelled AndAlso SourceTreeView.SelectedNode IsNot Nothing AndAlso DirectCast(SourceTreeView.SelectedNode, ExportItems.SourceTreeNode).NodeType < SPTreeNodeType.ListItem Then
+        If _isCancelled AndAlso SourceTreeView.SelectedNode IsNot Nothing AndAlso DirectCast(SourceTreeView.SelectedNode, SPTreeNode).NodeType < SPTreeNodeType.ListItem Then
             MessageBox.Show(StringTable.DecodeAt82746Len170(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         ElseIf Not _isCancelled AndAlso SourceListView.SelectedItems.Count = 0 AndAlso SearchListView.SelectedItems.Count = 0 Then
             MessageBox.Show(StringTable.DecodeAt79564Len178(), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -323,11 +323,11 @@ Partial Public Class ItemImportForm
 
     Private Sub ExpandRootNode(ByVal treeviewInstance As ExportItems.SharePointTreeView)
         If treeviewInstance IsNot Nothing Then
-            Dim siteCollectionNode As ExportItems.SourceTreeNode = Nothing
+            Dim siteCollectionNode As UI.SPTreeNode = Nothing
             Try
-                ' An empty tree throws on Nodes(0), and a root that is not a SourceTreeNode throws
+                ' An empty tree throws on Nodes(0), and a root that is not an SPTreeNode throws
                 ' on the cast. Both are logged, not raised.
-                siteCollectionNode = DirectCast(treeviewInstance.Nodes(0), ExportItems.SourceTreeNode)
+                siteCollectionNode = DirectCast(treeviewInstance.Nodes(0), UI.SPTreeNode)
                 If siteCollectionNode IsNot Nothing Then
                     siteCollectionNode.Expand()
                 End If

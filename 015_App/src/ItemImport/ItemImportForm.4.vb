@@ -13,14 +13,13 @@ Partial Public Class ItemImportForm
 
 #Region "Private Variables"
     Private _totalResults As Long
-    Private Property processStatusUpdater As StatusReporting.ProcessStatusReporter
 
     ''' <summary>
     ''' Every action runs inside Try/Finally, so the busy and indeterminate flags are cleared even
     ''' when an action throws. Exceptions are logged with the action name and never rethrown to the
     ''' reporter.
     ''' </summary>
-    Private Sub OnActionRequested(ByVal sender As Object, ByVal e As StatusReporting.ActionEventArgs)
+    Private Sub OnActionRequested(ByVal sender As Object, ByVal e As StatusReporting.ActionEventArgs) Handles processStatusUpdater.StatusChanged
         Try
             processStatusUpdater.SetBusy(True)
             Select Case e.ActionName()
@@ -114,7 +113,7 @@ Partial Public Class ItemImportForm
         Try
             ' The data folder and file name are joined by plain concatenation, and no separator is
             ' inserted. A failed save is only logged, so the favourite then exists in memory only.
-            Serialization.SettingsSerializer(Of FavoriteSettings).Save(_favoriteSettings, String.Concat(ConfigHelpers.AppDataPaths.DataFolder, App.Strings.StringTable.DecodeAt99446Len28))
+            ConfigHelpers.SettingsSerializer(Of FavoriteSettings).Save(_favoriteSettings, String.Concat(ConfigHelpers.AppDataPaths.DataFolder, App.Strings.StringTable.DecodeAt99446Len28))
         Catch ex As Exception
             Logging.ErrorLogger.Instance.WriteToLog(App.Strings.StringTable.DecodeAt28676Len34, App.Strings.StringTable.DecodeAt56198Len36, ex.Message)
         End Try
@@ -293,7 +292,7 @@ Partial Public Class ItemImportForm
         End If
     End Sub
 
-    Private Sub LoadSourceViews(ByVal sender As Object, ByVal e As ExportItems.ViewsLoadedEventArgs)
+    Private Sub LoadSourceViews(ByVal sender As Object, ByVal e As ListChangeEventArgs) Handles SourceTreeView.ListChange
         Dim viewItem As ExportItems.SourceViewMenuItem
         Try
             SourceViewOptions.Enabled = True
@@ -301,7 +300,7 @@ Partial Public Class ItemImportForm
             ' Clear runs through Invoke so the items are removed on the UI thread.
             Me.Invoke(New MethodInvoker(AddressOf SourceViewList.Items.Clear))
 
-            For Each viewInfo As ViewModel.WebViewInfo In e.Views
+            For Each viewInfo As SPView In e.Views
                 viewItem = New ExportItems.SourceViewMenuItem(viewInfo, AddressOf OnSourceViewItemClick)
                 ' Each new view starts unchecked. Checking happens only in OnSourceViewItemClick.
                 viewItem.Checked = False
@@ -388,7 +387,7 @@ Partial Public Class ItemImportForm
             ' This relies on the ServerMode ordering, because of the >= comparison. Servers below
             ' 2010 leave the search controls as they are.
             If _siteContext.ServerInfo.Mode >= ServerMode.SharePoint2010 Then
-                Dim searchSettings As ScopeModel.SearchConfiguration
+                Dim searchSettings As Search.SearchService
                 searchSettings = _siteContext.SearchSettings
                 _searchServiceType = searchSettings.ServiceType
                 ' For 2013 search the keyword box and button are disabled, and the advanced link
@@ -421,8 +420,8 @@ Partial Public Class ItemImportForm
         Try
             _searchRequest = _siteContext.CreateSearchQuery(_siteContext.SearchSettings)
             ' The row limit comes from the task settings and not from pageSize.
-            DirectCast(_searchRequest, ScopeModel.SearchQuery).SetRowLimit(_taskSettings.SearchRuleSettings.rowLimit)
-            DirectCast(_searchRequest, ScopeModel.SearchQuery).SetPageNumber(pageNumber)
+            DirectCast(_searchRequest, Search.Query).SetRowLimit(_taskSettings.SearchRuleSettings.rowLimit)
+            DirectCast(_searchRequest, Search.Query).SetPageNumber(pageNumber)
 
             ' The query text is the box text, a table separator and the formatted source path.
             ' Current-folder scope appends a further clause.
@@ -432,10 +431,10 @@ Partial Public Class ItemImportForm
                 queryText &= App.Strings.StringTable.DecodeAt46412Len114
             End If
 
-            DirectCast(_searchRequest, ScopeModel.SearchQuery).SetQueryText(queryText.Trim)
-            DirectCast(_searchRequest, ScopeModel.SearchQuery).SetEnableStemming(_taskSettings.SearchRuleSettings.EnableStemming)
-            DirectCast(_searchRequest, ScopeModel.SearchQuery).SetTrimDuplicates(_taskSettings.SearchRuleSettings.TrimDuplicates)
-            DirectCast(_searchRequest, ScopeModel.SearchQuery).SetIncludeRelevantResults(_taskSettings.SearchRuleSettings.IncludeRelevanceResults)
+            DirectCast(_searchRequest, Search.Query).SetQueryText(queryText.Trim)
+            DirectCast(_searchRequest, Search.Query).SetEnableStemming(_taskSettings.SearchRuleSettings.EnableStemming)
+            DirectCast(_searchRequest, Search.Query).SetTrimDuplicates(_taskSettings.SearchRuleSettings.TrimDuplicates)
+            DirectCast(_searchRequest, Search.Query).SetIncludeRelevantResults(_taskSettings.SearchRuleSettings.IncludeRelevanceResults)
 
             ' The tree must have its list view, site, request manager, service type and query set
             ' before LoadResults is called.
@@ -443,11 +442,11 @@ Partial Public Class ItemImportForm
             SearchTreeView.SetSiteUrl(_siteContext.SiteUrl())
             SearchTreeView.SetRequestManager(_siteContext.RequestManager)
             SearchTreeView.SetServiceType(_siteContext.SearchSettings.ServiceType)
-            SearchTreeView.SetQuery(DirectCast(_searchRequest, ScopeModel.SearchQuery))
+            SearchTreeView.SetQuery(DirectCast(_searchRequest, Search.Query))
             SearchTreeView.LoadResults()
 
             ' TotalRows is read after LoadResults, so it reflects the query just run.
-            _totalResults = CLng(DirectCast(_searchRequest, ScopeModel.SearchQuery).TotalRows())
+            _totalResults = CLng(DirectCast(_searchRequest, Search.Query).TotalRows())
             If _totalResults > 0 Then
                 ' Paging controls are enabled only above 100 results, which matches the page size
                 ' of 100 set in ResetSearchState. They are never disabled here.
@@ -512,11 +511,11 @@ Partial Public Class ItemImportForm
                 ' path at page index 0.
                 If _siteContext.ServerInfo.Mode <= ServerMode.SharePoint2010 Then
                     ExecuteSearch()
-                    _totalResults = CType(_legacySearch, ScopeModel.SearchQuery).TotalRows()
+                    _totalResults = CType(_legacySearch, Search.Query).TotalRows()
                 Else
                     _pageNumber = 0
                     ExecuteSearchAndUpdateView()
-                    _totalResults = CType(_keywordSearch, ScopeModel.SearchQuery).TotalRows()
+                    _totalResults = CType(_keywordSearch, Search.Query).TotalRows()
                 End If
                 If _totalResults > 100 Then
                     NextButton.Enabled = True

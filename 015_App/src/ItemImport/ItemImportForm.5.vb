@@ -135,7 +135,7 @@ Namespace ItemImport
 
                 'Select the type of results to be returned for this search query
                 Select Case _taskSettings.SearchRuleSettings.SearchResultsType
-                    Case SearchResultType.People
+                    Case UI.SearchResultType.People
                         'Search scope
                         If _taskSettings.SearchRuleSettings.SearchEnumeration <> SearchEnumerationLevel.None Then
                             If Not String.IsNullOrEmpty(_refinerText) Then
@@ -172,14 +172,14 @@ Namespace ItemImport
                 End Select
                 If Not String.IsNullOrEmpty(_taskSettings.SearchRuleSettings.Scope) Then
                     Dim scopes As IEnumerable = _siteContext.GetSite().GetScopes().Cast(Of Object)() _
-                        .Select(New Func(Of Object, ScopeModel.ScopeItem)(AddressOf CastScope)) _
-                        .Where(New Func(Of ScopeModel.ScopeItem, Boolean)(AddressOf MatchesScope)) _
-                        .Select(New Func(Of ScopeModel.ScopeItem, ScopeModel.ScopeItem)(AddressOf IdentityScope))
+                        .Select(New Func(Of Object, Search.Scope)(AddressOf CastScope)) _
+                        .Where(New Func(Of Search.Scope, Boolean)(AddressOf MatchesScope)) _
+                        .Select(New Func(Of Search.Scope, Search.Scope)(AddressOf IdentityScope))
 
 
                     ' Only the first matching scope is used. When none matches, the call on the
                     ' empty result throws, the catch logs it, and the query text is never set.
-                    queryText = String.Format(StringTable.DecodeAt47790Len36(), queryText, scopes.Cast(Of ScopeModel.ScopeItem)().FirstOrDefault().GetScopeName().ToString())
+                    queryText = String.Format(StringTable.DecodeAt47790Len36(), queryText, scopes.Cast(Of Search.Scope)().FirstOrDefault().GetScopeName().ToString())
 
                 End If
                 _keywordSearch.SetQueryText(queryText)
@@ -545,7 +545,7 @@ Namespace ItemImport
 
         Private Sub OpenSelectedItemUrl(ByVal sender As Object, ByVal e As EventArgs) Handles _
             SearchListView.DoubleClick
-            Dim selectedItem As ExportItems.SourceTreeNode = CType(SearchListView.FocusedItem.Tag, ExportItems.SourceTreeNode)
+            Dim selectedItem As SPTreeNode = CType(SearchListView.FocusedItem.Tag, SPTreeNode)
             Process.Start(StringTable.DecodeAt75970Len24(), selectedItem.Path)
         End Sub
 

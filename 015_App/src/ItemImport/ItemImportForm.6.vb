@@ -44,7 +44,6 @@ Partial Public Class ItemImportForm
     Private _exportLocation As String = Environment.UserDomainName & StringTable.DecodeAt8050Len2() & Environment.UserName
     Private _lastSearchText As String = String.Empty
 
-    Private Property processStatusUpdater As ProcessStatusReporter
 
     Private Delegate Function TreeNodeSelector(ByVal node As TreeNode) As Integer
     Private Delegate Function ExportItemHandler(ByVal sourcePath As String, ByVal title As String, ByVal destinationPath As String, ByVal FolderTraversal As String, ByVal ItemType As Integer, ByVal ButtonText As String) As Boolean
@@ -166,13 +165,13 @@ Partial Public Class ItemImportForm
     End Sub
 
     Private Sub ProcessListViewItems(ByVal items As ListView.SelectedListViewItemCollection)
-        Dim node As SourceTreeNode
-        Dim item As ExportListItem
+        Dim node As Pelvera.SharePoint.Remoting.UI.SPTreeNode
+        Dim item As Pelvera.SharePoint.Remoting.UI.SPListViewItem
         Try
             For Each item In items
-                ' Each item's Tag must hold a SourceTreeNode. A failed cast ends the loop, because
+                ' Each item's Tag must hold an SPTreeNode. A failed cast ends the loop, because
                 ' the exception is caught outside it, and the remaining items are skipped.
-                node = CType(item.Tag, SourceTreeNode)
+                node = CType(item.Tag, Pelvera.SharePoint.Remoting.UI.SPTreeNode)
                 ' The enum is compared through its Integer value, so this test depends on that
                 ' underlying value.
                 If CInt(node.NodeType) <> 512 Then
@@ -186,16 +185,16 @@ Partial Public Class ItemImportForm
         End Try
     End Sub
 
-    Private Shared Function CastScope(ByVal scopes As Object) As ScopeItem
-        Return CType(scopes, ScopeItem)
+    Private Shared Function CastScope(ByVal scopes As Object) As Scope
+        Return CType(scopes, Scope)
     End Function
 
-    Private Shared Function MatchesScope(ByVal scopes As ScopeItem) As Boolean
+    Private Shared Function MatchesScope(ByVal scopes As Scope) As Boolean
         ' Case-sensitive under the current culture.
         Return String.Equals(scopes.GetName(), StringTable.DecodeAt36458Len48(), StringComparison.CurrentCulture)
     End Function
 
-    Private Shared Function IdentityScope(ByVal scopes As ScopeItem) As ScopeItem
+    Private Shared Function IdentityScope(ByVal scopes As Scope) As Scope
         Return scopes
     End Function
 

@@ -4,3 +4,7 @@ Imports System.Runtime.CompilerServices
 
 <Assembly: InternalsVisibleTo("SharePointServer.Tests")>
 <Assembly: InternalsVisibleTo("SharePointRemoting.Tests")>
+
+
+' 015's items editor reads the login dialog's password box (CredentialDialog.txtPassword).
+<Assembly: InternalsVisibleTo("Pelvera.SPListX.UI")>

@@ -147,6 +147,13 @@ Namespace Pelvera.SharePoint.Remoting.Search
         None
         ' The search service 013's list exporter starts with.
         ManagedSearchService
+        ' The names 015's items editor gives the services (SharePoint 2013's FAST-based search, 2010's enterprise
+        ' search, the standard search of Windows/Foundation servers; its default is the enum's first).
+        SharepointServer2013Search = FASTSearch
+        SharepointServer2010Search = EnterpriseSearch
+        WindowsServer2008Search = StandardSearch
+        SharePointSearch = StandardSearch
+        [Default] = FASTSearch
     End Enum
 
     Public Enum QueryType
@@ -231,11 +238,17 @@ Namespace Pelvera.SharePoint.Remoting.UI
     Public Enum ScopeLevel
         CurrentSiteAndSubSite = 0
         AllContentInIndex
+        ' 015's items editor names the whole index the tenant's.
+        Tenant = AllContentInIndex
     End Enum
 
     Public Enum SearchEnumerationLevel
         All = 0
         ItemsOnly
+        ' 015's items editor: the child sites are enumerated (All), or none of the structure (the current folder's items).
+        AllChildSites = All
+        None = ItemsOnly
+        CurrentFolder = ItemsOnly
     End Enum
 
     Public Enum PropertyComeFrom

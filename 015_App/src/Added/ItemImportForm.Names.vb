@@ -1,0 +1,379 @@
+' The names the items editor (ItemImport.ItemImportForm, another version's code) gives to members that stand in the
+' built model under other names: 032's tree node, web, version, queries, scopes and request manager, 013's task
+' settings and item tables, and 015's status reporter. Each hands on to the member that does that work.
+Imports System.Net
+Imports System.Runtime.CompilerServices
+Imports Pelvera.SharePoint.Remoting
+Imports Pelvera.SharePoint.Remoting.RequestManagement
+Imports Pelvera.SharePoint.Remoting.UI
+Imports Pelvera.SPListX.Exporting.Model
+
+Public Module ItemImportFormNames
+
+    ' --- 032 SPTreeNode ---
+    <Extension()> Public Function NodeType(ByVal node As SPTreeNode) As SPTreeNodeType
+        Return node.Type
+    End Function
+
+    <Extension()> Public Function ServerRelativeURL(ByVal node As SPTreeNode) As String
+        Return node.RelativeUrl
+    End Function
+
+    <Extension()> Public Function GetUrl(ByVal node As SPTreeNode) As String
+        Return node.AbsoluteUrl
+    End Function
+
+    ' --- 032 SPWeb: the connected site ---
+    <Extension()> Public Function GetSiteUrl(ByVal web As SPWeb) As String
+        Return web.Url
+    End Function
+
+    <Extension()> Public Function SiteUrl(ByVal web As SPWeb) As String
+        Return web.Url
+    End Function
+
+    <Extension()> Public Function GetSite(ByVal web As SPWeb) As ExportItems.SearchSite
+        Return New ExportItems.SearchSite(web)
+    End Function
+
+    <Extension()> Public Function SearchSettings(ByVal web As SPWeb) As Search.SearchService
+        Return web.AssociatedSearchService
+    End Function
+
+    <Extension()> Public Function ServerInfo(ByVal web As SPWeb) As SPVersion
+        Return web.Version
+    End Function
+
+    <Extension()> Public Function GetServerInfo(ByVal web As SPWeb) As SPVersion
+        Return web.Version
+    End Function
+
+    ''' <summary>The query of the servers before 2013 (full-text SQL over the web's search service).</summary>
+    <Extension()> Public Function CreateSearchQuery(ByVal web As SPWeb, ByVal searchService As Search.SearchService) As Search.Query
+        Return web.CreateFullTextSqlQuery(searchService)
+    End Function
+
+    ' --- 032 SPVersion ---
+    <Extension()> Public Function Mode(ByVal version As SPVersion) As SPVersionFamily
+        Return version.Family
+    End Function
+
+    <Extension()> Public Function GetVersionFamily(ByVal version As SPVersion) As SPVersionFamily
+        Return version.Family
+    End Function
+
+    ' --- 032 Search.Query ---
+    <Extension()> Public Sub SetStartRow(ByVal query As Search.Query, ByVal startRow As Long)
+        query.StartAt = startRow
+    End Sub
+
+    <Extension()> Public Function GetStartRow(ByVal query As Search.Query) As Long
+        Return query.StartAt
+    End Function
+
+    <Extension()> Public Sub SetRowLimit(ByVal query As Search.Query, ByVal rowLimit As Long)
+        query.RowLimit = rowLimit
+    End Sub
+
+    ''' <summary>The first row of the page (pages of RowLimit rows, the first page is 1).</summary>
+    <Extension()> Public Sub SetPageNumber(ByVal query As Search.Query, ByVal pageNumber As Long)
+        query.StartAt = Math.Max(pageNumber - 1, 0) * query.RowLimit + 1
+    End Sub
+
+    ''' <summary>The task's result type (032 UI enum) as the query's (032 Search enum): the same members in the same order.</summary>
+    <Extension()> Public Sub SetResultType(ByVal query As Search.Query, ByVal resultType As UI.SearchResultType)
+        query.ResultType = CType(CInt(resultType), Search.SearchResultType)
+    End Sub
+
+    <Extension()> Public Sub SetIncludeRelevantResults(ByVal query As Search.Query, ByVal include As Boolean)
+        query.IncludeRelevanceResults = include
+    End Sub
+
+    <Extension()> Public Sub SetEnableStemming(ByVal query As Search.Query, ByVal enable As Boolean)
+        query.EnableStemming = enable
+    End Sub
+
+    <Extension()> Public Sub SetTrimDuplicates(ByVal query As Search.Query, ByVal trim As Boolean)
+        query.TrimDuplicates = trim
+    End Sub
+
+    <Extension()> Public Sub SetQueryText(ByVal query As Search.Query, ByVal queryText As String)
+        query.QueryString = queryText
+    End Sub
+
+    ''' <summary>The number of results the server counted (the query's Count text; 0 before a search).</summary>
+    <Extension()> Public Function GetTotalRows(ByVal query As Search.Query) As Long
+        Dim total As Long
+        Long.TryParse(query.Count, total)
+        Return total
+    End Function
+
+    <Extension()> Public Function TotalRows(ByVal query As Search.Query) As Long
+        Return GetTotalRows(query)
+    End Function
+
+    <Extension()> Public Function GetErrorMessage(ByVal query As Search.Query) As String
+        Return query.ErrorMessage
+    End Function
+
+    ''' <summary>032's queries carry no scope filter of their own: empty, so the caller adds none.</summary>
+    <Extension()> Public Function GetScopeFilter(ByVal query As Search.Query) As String
+        Return String.Empty
+    End Function
+
+    ' --- 032 Search.Scope ---
+    <Extension()> Public Function GetName(ByVal scope As Search.Scope) As String
+        Return scope.DisplayName
+    End Function
+
+    <Extension()> Public Function GetScopeName(ByVal scope As Search.Scope) As String
+        Return scope.DisplayName
+    End Function
+
+    ' --- 032 HttpRequestManager ---
+    <Extension()> Public Function GetCredential(ByVal manager As HttpRequestManager) As ICredentials
+        Return manager.Credentials
+    End Function
+
+    ''' <summary>The account of the connection's credential (domain\user; empty for the process's own credential).</summary>
+    <Extension()> Public Function GetCurrentUserName(ByVal manager As HttpRequestManager) As String
+        Dim credential As NetworkCredential = TryCast(manager.Credentials, NetworkCredential)
+        If credential Is Nothing OrElse String.IsNullOrEmpty(credential.UserName) Then Return String.Empty
+        Return If(String.IsNullOrEmpty(credential.Domain), credential.UserName, credential.Domain & "\" & credential.UserName)
+    End Function
+
+    <Extension()> Public Function GetLoggedOnUser(ByVal manager As HttpRequestManager) As String
+        Return GetCurrentUserName(manager)
+    End Function
+
+    <Extension()> Public Function ObjectResolver(ByVal manager As HttpRequestManager) As SoapRequestManager
+        Return manager.Soap
+    End Function
+
+    ''' <summary>Connects with the items editor's status reporter (its own messages show; the connection reports none).</summary>
+    <Extension()> Public Function Connect(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProcessStatusReporter) As SPWeb
+        Return manager.Connect(url, fileUrl)
+    End Function
+
+    ' --- 015 SiteWebContext (the export-items page's connected web) ---
+    <Extension()> Public Function URL(ByVal web As SiteWebContext) As String
+        Return web.GetURL()
+    End Function
+
+    ' --- 013 TaskSettings: the task's type and its tables of items to export ---
+    <Extension()> Public Function GetObjectType(ByVal task As TaskSettings) As String
+        Return task.GetExportMode()
+    End Function
+
+    <Extension()> Public Function ModuleName(ByVal task As TaskSettings) As String
+        Return task.GetExportMode()
+    End Function
+
+    <Extension()> Public Function GetTaskTypeName(ByVal task As TaskSettings) As String
+        Return task.GetExportMode()
+    End Function
+
+    ''' <summary>The task's items to export (013 TaskSettings.ExportItems).</summary>
+    <Extension()> Public Function ContentSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function ListSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function GetListSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    ''' <summary>The items of the task's search (013 TaskSettings.SearchItems).</summary>
+    <Extension()> Public Function SessionAttachmentSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.SearchItems
+    End Function
+
+    <Extension()> Public Function BrowserSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.SearchItems
+    End Function
+
+    <Extension()> Public Function GetWorkspaceSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.SearchItems
+    End Function
+
+    ' --- 013 ItemSource ---
+    <Extension()> Public Sub RemoveFile(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As Object, ByVal location As Object)
+        items.DeleteRow(CStr(itemId), CStr(location))
+    End Sub
+
+    ''' <summary>Gives the item a new export location (the editor's change-location).</summary>
+    <Extension()> Public Sub AddNewRow(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String, ByVal newLocation As String)
+        items.UpdateValue(itemId, location, newLocation)
+    End Sub
+
+    ' --- 015 status reporter ---
+    <Extension()> Public Sub SetBusy(ByVal reporter As usynL.ProcessStatusReporter, ByVal busy As Boolean)
+        reporter.ProgressVisible = busy
+    End Sub
+
+    <Extension()> Public Sub SetIndeterminate(ByVal reporter As usynL.ProcessStatusReporter, ByVal indeterminate As Boolean)
+        reporter.ProgressMarquee = indeterminate
+    End Sub
+
+    <Extension()> Public Sub StartProgress(ByVal reporter As usynL.ProcessStatusReporter, ByVal statusText As String)
+        reporter.ProgressVisible = True
+        reporter.UpdateStatus(statusText)
+    End Sub
+
+    <Extension()> Public Sub EnableCancel(ByVal reporter As usynL.ProcessStatusReporter, ByVal enabled As Boolean)
+        reporter.CancelEnabled = enabled
+    End Sub
+
+    <Extension()> Public Function ProgressForm(ByVal reporter As usynL.ProcessStatusReporter) As Form
+        Return reporter.Dialog
+    End Function
+
+    <Extension()> Public Function ActionName(ByVal e As usynL.ActionEventArgs) As String
+        Return e.GetStatusKey()
+    End Function
+
+End Module
+
+''' <summary>The address of the web that holds a page (032 SPSite.GetWebUrl).</summary>
+Public NotInheritable Class SiteUrlUtility
+
+    Private Sub New()
+    End Sub
+
+    Public Shared Function GetCurrentWebUrl(ByVal pageUrl As String, ByVal manager As HttpRequestManager) As String
+        Return SPSite.GetWebUrl(pageUrl, manager)
+    End Function
+
+End Class
+
+''' <summary>The program's name, which the site connections hand to the request manager.</summary>
+Public NotInheritable Class AppConfiguration
+
+    Private Sub New()
+    End Sub
+
+    Public Shared Function GetApplicationName() As String
+        Return ApplicationInfo.ProductName
+    End Function
+
+End Class
+
+Namespace __nb8ba5f829a2381c1265c2bf9
+
+    ''' <summary>A folder path in its full form without a trailing separator (the items editor compares a typed path with it).</summary>
+    Public NotInheritable Class UrlHelper
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Function NormalizePath(ByVal folderPath As String) As String
+            Return IO.Path.GetFullPath(folderPath).TrimEnd(IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar)
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace ItemImport
+
+    ''' <summary>The credentials the trial search runs with (the items editor's signed-in user).</summary>
+    Public NotInheritable Class SearchForm
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Property Credentials As ICredentials
+
+        Public Shared Property SearchCredentials As ICredentials
+            Get
+                Return Credentials
+            End Get
+            Set(ByVal value As ICredentials)
+                Credentials = value
+            End Set
+        End Property
+
+    End Class
+
+End Namespace
+
+Namespace ConfigHelpers
+
+    Partial Class AppDataPaths
+
+        ''' <summary>The program's data folder (the items editor's export folder for items without files).</summary>
+        Public Shared Function GetApplicationDataFolder() As String
+            Return GetDataFolder()
+        End Function
+
+        Public Shared Function GetMyDocumentsPath() As String
+            Return GetDefaultExportFolder()
+        End Function
+
+        ''' <summary>The folder of the favorites file (as the favorites form keeps it).</summary>
+        Public Shared Function GetFolderPath() As String
+            Return GetLocalStoragePath()
+        End Function
+
+        Public Shared ReadOnly Property DataFolder As String
+            Get
+                Return GetLocalStoragePath()
+            End Get
+        End Property
+
+    End Class
+
+    Friend NotInheritable Class NativeMethods
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>Locks the window's redrawing; IntPtr.Zero releases the lock (user32's LockWindowUpdate).</summary>
+        Public Shared Function LockWindowUpdate(ByVal windowHandle As IntPtr) As Boolean
+            Return Pelvera.Windows.Application.UI.UIManagement.LockWindowUpdate(windowHandle)
+        End Function
+
+    End Class
+
+    ''' <summary>The stored logon profiles of the trial search's users (016's profile store, as the site pages keep them).</summary>
+    Partial Class CredentialStore
+
+        Public Shared Function IsTrialUserAdded(ByVal userName As String) As Boolean
+            Return AppEnvironment.CredentialHelper.IsProfileExists(userName)
+        End Function
+
+        Public Shared Function GetTrialCredential(ByVal userName As String) As NetworkCredential
+            Return TryCast(AppEnvironment.CredentialHelper.GetNetworkCredential(userName), NetworkCredential)
+        End Function
+
+        Public Shared Function AddTrialUser(ByVal userName As String, ByVal password As String) As Boolean
+            Return AppEnvironment.CredentialHelper.AddProfile(userName, password)
+        End Function
+
+        Public Shared Function UpdateTrialUser(ByVal userName As String, ByVal password As String) As Boolean
+            Return AppEnvironment.CredentialHelper.UpdateProfile(userName, password)
+        End Function
+
+        ''' <summary>The signed-in Windows account (domain\user).</summary>
+        Public Shared Function GetEncryptedCurrentSignedInUserName() As String
+            Return Environment.UserDomainName & "\" & Environment.UserName
+        End Function
+
+        Public Shared Function GetCurrentNetworkCredential() As NetworkCredential
+            Return CredentialCache.DefaultNetworkCredentials
+        End Function
+
+    End Class
+
+    Partial Class SettingsSerializer(Of T As Class)
+
+        Public Shared Function Deserialize(ByVal filePath As String) As T
+            Return Load(filePath)
+        End Function
+
+    End Class
+
+End Namespace
