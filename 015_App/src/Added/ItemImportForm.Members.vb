@@ -18,6 +18,15 @@ Partial Public Class ItemImportForm
     Private _legacySearch As Search.Query
     Private _advancedSearch As Search.Query
 
+    Private ReadOnly _sharePointListFields As New Dictionary(Of String, List(Of String))
+
+    ''' <summary>The field titles of each source item's web, list or folder, which the export-items page fetches once per item.</summary>
+    Public ReadOnly Property SharePointListFields As Dictionary(Of String, List(Of String))
+        Get
+            Return _sharePointListFields
+        End Get
+    End Property
+
     Private Delegate Sub AddItemDelegate(ByVal item As ExportItems.SourceViewMenuItem)
 
     ''' <summary>

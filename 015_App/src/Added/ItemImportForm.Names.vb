@@ -155,9 +155,45 @@ Public Module ItemImportFormNames
         Return manager.Connect(url, fileUrl)
     End Function
 
-    ' --- 015 SiteWebContext (the export-items page's connected web) ---
-    <Extension()> Public Function URL(ByVal web As SiteWebContext) As String
-        Return web.GetURL()
+    ' --- the connected web (SiteWebContext/SourceSiteContext = 032 SPWeb) under the site pages' and navigators' names ---
+    <Extension()> Public Function GetURL(ByVal web As SPWeb) As String
+        Return web.Url
+    End Function
+
+    ''' <summary>The object that answers the web's server version (BuildVersion): its request manager.</summary>
+    <Extension()> Public Function ManagementObject(ByVal web As SPWeb) As HttpRequestManager
+        Return web.RequestManager
+    End Function
+
+    ''' <summary>The export-items page's connector (032 HttpRequestManager) opens the web with the page's status updater.</summary>
+    <Extension()> Public Function OpenWeb(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal updater As WizardFramework.StatusUpdater) As SPWeb
+        Return manager.Connect(url, fileUrl)
+    End Function
+
+    ''' <summary>The object resolver of the request manager (its SOAP requests), as the export-items page names it.</summary>
+    <Extension()> Public Function GetRequestor(ByVal manager As HttpRequestManager) As SoapRequestManager
+        Return manager.Soap
+    End Function
+
+    ' --- 032 field owners as the export-items page reads their fields (web, list, folder: the list's) ---
+    <Extension()> Public Function Items(ByVal web As SPWeb) As SPFieldCollection
+        Return web.Fields
+    End Function
+
+    <Extension()> Public Function FieldCollection(ByVal list As SPList) As SPFieldCollection
+        Return list.Fields
+    End Function
+
+    <Extension()> Public Function FieldCollection(ByVal folder As SPFolder) As SPFieldCollection
+        Return folder.ContainingList.Fields
+    End Function
+
+    <Extension()> Public Function Items(ByVal fields As SPFieldCollection) As SPFieldCollection
+        Return fields
+    End Function
+
+    <Extension()> Public Function IsHidden(ByVal field As SPField) As Boolean
+        Return field.Hidden
     End Function
 
     ' --- 013 TaskSettings: the task's type and its tables of items to export ---
@@ -175,6 +211,10 @@ Public Module ItemImportFormNames
 
     ''' <summary>The task's items to export (013 TaskSettings.ExportItems).</summary>
     <Extension()> Public Function ContentSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function SourceFieldsDataSet(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function
 
@@ -373,6 +413,133 @@ Namespace ConfigHelpers
         Public Shared Function Deserialize(ByVal filePath As String) As T
             Return Load(filePath)
         End Function
+
+    End Class
+
+End Namespace
+
+Namespace WizardFramework
+
+    ''' <summary>The key and argument of the work the export-items page's status dialog runs.</summary>
+    Public Class ProgressEventArgs
+        Inherits EventArgs
+
+        Private ReadOnly _status As String
+        Private ReadOnly _data As Object
+
+        Public Sub New(ByVal status As String, ByVal data As Object)
+            _status = status
+            _data = data
+        End Sub
+
+        Public ReadOnly Property Status As String
+            Get
+                Return _status
+            End Get
+        End Property
+
+        Public ReadOnly Property Data As Object
+            Get
+                Return _data
+            End Get
+        End Property
+
+    End Class
+
+    ''' <summary>017's status dialog controller under the export-items page's names: the keyed work is raised as StatusChanged.</summary>
+    Public Class StatusUpdater
+        Inherits usynL.StatusDialogController
+
+        Public Event StatusChanged(ByVal sender As Object, ByVal e As ProgressEventArgs)
+
+        Public Sub New(ByVal supportsCancel As Boolean)
+            MyBase.New(supportsCancel)
+        End Sub
+
+        ''' <summary>Whether the page's work is running (set by the page around each piece of work).</summary>
+        Public Property IsRunning As Boolean
+
+        ''' <summary>A running bar while the work of unknown length goes on.</summary>
+        Public WriteOnly Property IsBusy As Boolean
+            Set(ByVal value As Boolean)
+                ProgressMarquee = value
+            End Set
+        End Property
+
+        Public Sub ShowStatus(ByVal statusText As String)
+            UpdateStatus(statusText)
+        End Sub
+
+        ''' <summary>Shows the status dialog over the owner and raises StatusChanged with the key and argument on its worker.</summary>
+        Public Sub ReportStatus(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Private Sub OnStatusProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent StatusChanged(sender, New ProgressEventArgs(e.Key, e.Argument))
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace AppEnvironment
+
+    ''' <summary>The export-items page's names for the stored logon profiles and the signed-in account.</summary>
+    Partial Public Class CredentialHelper
+
+        ''' <summary>Whether the account has a stored logon profile (whose credentials the page then takes).</summary>
+        Public Shared Function IsWellFormedDomainUser(ByVal userName As String) As Boolean
+            Return IsProfileExists(userName)
+        End Function
+
+        Public Shared Function GetDomainCredentials(ByVal userName As String) As ICredentials
+            Return GetNetworkCredential(userName)
+        End Function
+
+        ''' <summary>The signed-in Windows account (domain\user).</summary>
+        Public Shared Function GetCurrentUser() As String
+            Return Environment.UserDomainName & "\" & Environment.UserName
+        End Function
+
+        Public Shared Function GetDefaultUserCreds() As ICredentials
+            Return CredentialCache.DefaultNetworkCredentials
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace ActivityReports
+
+    ''' <summary>
+    ''' The folder traversal choice of an item to export (App.ImportOptions.ImportOptionsDialog) as the export-items page
+    ''' opens it: with the item's field titles (whose value may tag the exported folders) and the folder tag it keeps.
+    ''' </summary>
+    Public Class FolderTraversalDialog
+        Inherits App.ImportOptions.ImportOptionsDialog
+
+        Private ReadOnly _fields As List(Of String)
+
+        Public Sub New(ByVal fields As List(Of String))
+            MyBase.New()
+            _fields = fields
+        End Sub
+
+        Public Sub New(ByVal mustEnableOptions As Boolean, ByVal fields As List(Of String))
+            MyBase.New(mustEnableOptions)
+            _fields = fields
+        End Sub
+
+        ''' <summary>The field titles of the item's web, list or folder (Nothing when not fetched).</summary>
+        Public ReadOnly Property Fields As List(Of String)
+            Get
+                Return _fields
+            End Get
+        End Property
+
+        ''' <summary>The field whose value tags the item's folders (kept as the page gives it).</summary>
+        Public Property FolderTag As String
 
     End Class
 

@@ -2629,5 +2629,11 @@ Friend NotInheritable Class ReportStrings
     Friend Shared Function μ() As String
         Return NameOf(μ)
     End Function
+    Friend Shared Function Λ() As String
+        Return NameOf(Λ)
+    End Function
+    Friend Shared Function Њ() As String
+        Return NameOf(Њ)
+    End Function
 End Class
 End Namespace

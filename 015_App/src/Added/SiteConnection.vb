@@ -1,6 +1,6 @@
 ' The list exporter's site page (App.Export.Forms.SiteConnectionPage) connects through these, written from that page:
-' the site connector CredentialResolver (credential, time-out, authentication mode, provider, owner window) makes the
-' connected web (SiteWebContext, the navigators' SourceSiteContext) over 032's HttpRequestManager; the page runs the
+' the site connector CredentialResolver (credential, time-out, authentication mode, provider, owner window) connects
+' to the web (SiteWebContext, the navigators' SourceSiteContext: 032's SPWeb) over 032's HttpRequestManager; the page runs the
 ' check behind the status dialog (StatusUpdater: 017's status dialog controller under the names the page calls).
 Imports System.Net
 Imports System.Windows.Forms
@@ -44,41 +44,6 @@ Namespace usynL
 
 End Namespace
 
-''' <summary>The connected source web: its address and the request manager that reaches it.</summary>
-Public Class SiteWebContext
-    Implements IDisposable
-
-    Private ReadOnly webUrl As String
-    Private manager As HttpRequestManager
-
-    Public Sub New(ByVal url As String, ByVal requestManager As HttpRequestManager)
-        webUrl = url
-        manager = requestManager
-    End Sub
-
-    Public Function GetURL() As String
-        Return webUrl
-    End Function
-
-    Public ReadOnly Property RequestManager As HttpRequestManager
-        Get
-            Return manager
-        End Get
-    End Property
-
-    ''' <summary>The object that answers the web's server version (BuildVersion): its request manager.</summary>
-    Public ReadOnly Property ManagementObject As HttpRequestManager
-        Get
-            Return manager
-        End Get
-    End Property
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        manager = Nothing
-    End Sub
-
-End Class
-
 ''' <summary>Connects to a SharePoint web with a credential, authentication mode and provider.</summary>
 Public Class CredentialResolver
 
@@ -97,13 +62,14 @@ Public Class CredentialResolver
     End Sub
 
     ''' <summary>
-    ''' The web at the address, reached through a new request manager (whose construction checks the request parity:
-    ''' the 015 files name no parity value, so the empty one goes in and a refusal reaches the page as its error).
+    ''' The web at the address (032 SPWeb, what HttpRequestManager.Connect returns), reached through a new request
+    ''' manager (whose construction checks the request parity: the 015 files name no parity value, so the empty one
+    ''' goes in and a refusal reaches the page as its error).
     ''' </summary>
     Public Function CreateSharePointWeb(ByVal url As String, ByVal requestParity As String, ByVal updater As usynL.StatusUpdater) As SiteWebContext
         updater.SetMessage(url)
         Dim manager As New HttpRequestManager(credential, requestParity, authenticationMode, provider, owner)
-        Return New SiteWebContext(url, manager)
+        Return manager.Connect(url)
     End Function
 
 End Class
@@ -240,6 +206,13 @@ Namespace ActivityReports
         Public Shared Function GetTimeout() As Integer
             Return 100000
         End Function
+
+        ''' <summary>The program's name, which the export-items page hands to its site connector (as the items editor does).</summary>
+        Public Shared ReadOnly Property ApplicationName As String
+            Get
+                Return AppConfiguration.GetApplicationName()
+            End Get
+        End Property
 
     End Class
 

@@ -16,14 +16,14 @@ Namespace App.Export.Forms
         ''' One editor lives as long as the page, so its SharePointListFields cache carries over
         ''' between clicks.
         ''' </summary>
-        Private taskEditor As New SearchResultsUI.ExportTaskEditor
+        Private taskEditor As New ItemImport.ItemImportForm
 
         Private currentTaskSettings As TaskSettings
 
         ''' <summary>
         ''' The source web used for fetching fields.
         ''' </summary>
-        Private currentWeb As Pelvera.SharePoint.Remoting.Web
+        Private currentWeb As SourceSiteContext
         Private selectedCount As Integer = 0
         Private remoteObject As Object = Nothing
         Private remoteKind As RemoteObjectType = Nothing
@@ -190,13 +190,13 @@ Namespace App.Export.Forms
                 ' editor or fetch fields.
                 If String.IsNullOrEmpty(currentTaskSettings.SourceSite.URL) Then
                     System.Windows.Forms.MessageBox.Show(ReportStrings.drq(),
-                     Branding.ProductInfo.ProductTitle,
+                     ApplicationInfo.ProductTitle,
                      MessageBoxButtons.OK,
                       MessageBoxIcon.Exclamation)
                     canProceed = False
                     Exit Sub
                 End If
-                Dim resolver As New Connectivity.CredentialResolver(credential, ActivityReports.AppContext.ApplicationName, currentTaskSettings.SourceSite.AuthenticationMode, currentTaskSettings.SourceSite.Provider, Me.FindForm())
+                Dim resolver As New ITreeViewEventHandler(credential, ActivityReports.AppContext.ApplicationName, currentTaskSettings.SourceSite.AuthenticationMode, currentTaskSettings.SourceSite.Provider, Me.FindForm())
                 currentWeb = resolver.OpenWeb(currentTaskSettings.SourceSite.URL, "", processStatusUpdater)
 
             Catch ex As Exception
@@ -268,12 +268,12 @@ Namespace App.Export.Forms
                                     ' so a kind of zero adds no entry.
                                     If remoteObject IsNot Nothing AndAlso remoteKind <> Nothing Then
                                         If (remoteKind = RemoteObjectType.Web) Then
-                                            Dim webFieldCollection As FieldModel.FieldItemCollection = CType(remoteObject, FieldModel.FieldItemCollection)
+                                            Dim webFieldCollection As Pelvera.SharePoint.Remoting.SPWeb = CType(remoteObject, Pelvera.SharePoint.Remoting.SPWeb)
                                             Dim targetfiles As New List(Of String)
                                             ' Hidden fields and empty or repeated titles are
                                             ' skipped; for example visible titles "Title", "Title"
                                             ' and "" give the list {"Title"}.
-                                            For Each webfield As FieldModel.FieldItem In webFieldCollection.Items
+                                            For Each webfield As Pelvera.SharePoint.Remoting.SPField In webFieldCollection.Items
                                                 If Not webfield.IsHidden() Then
                                                     Dim sss As String = webfield.Title()
                                                     If Not String.IsNullOrEmpty(sss) AndAlso Not targetfiles.Contains(sss) Then
@@ -284,9 +284,9 @@ Namespace App.Export.Forms
                                             Next
                                             taskEditor.SharePointListFields.Add(fieldvalue, targetfiles)
                                         ElseIf (remoteKind = RemoteObjectType.List) Then
-                                            Dim listObject As FieldModel.FieldContainer = CType(remoteObject, FieldModel.FieldContainer)
+                                            Dim listObject As Pelvera.SharePoint.Remoting.SPList = CType(remoteObject, Pelvera.SharePoint.Remoting.SPList)
                                             Dim targetfields As New List(Of String)
-                                            For Each listfield As FieldModel.FieldItem In listObject.FieldCollection.Items
+                                            For Each listfield As Pelvera.SharePoint.Remoting.SPField In listObject.FieldCollection.Items
                                                 If Not listfield.IsHidden() Then
                                                     Dim sss As String = listfield.Title()
                                                     If Not String.IsNullOrEmpty(sss) AndAlso Not targetfields.Contains(sss) Then
@@ -298,9 +298,9 @@ Namespace App.Export.Forms
                                             Next
                                             taskEditor.SharePointListFields.Add(fieldvalue, targetfields)
                                         ElseIf (remoteKind = RemoteObjectType.Folder) Then
-                                            Dim folderObject As FieldModel.FieldGroup = CType(remoteObject, FieldModel.FieldGroup)
+                                            Dim folderObject As Pelvera.SharePoint.Remoting.SPFolder = CType(remoteObject, Pelvera.SharePoint.Remoting.SPFolder)
                                             Dim fields As New List(Of String)
-                                            For Each folderfield As FieldModel.FieldItem In folderObject.FieldCollection.Items
+                                            For Each folderfield As Pelvera.SharePoint.Remoting.SPField In folderObject.FieldCollection.Items
                                                 If Not folderfield.IsHidden() Then
                                                     Dim sss As String = folderfield.Title()
                                                     If Not String.IsNullOrEmpty(sss) AndAlso Not fields.Contains(sss) Then

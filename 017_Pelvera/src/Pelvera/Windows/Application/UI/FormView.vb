@@ -127,10 +127,13 @@ Namespace Pelvera.Windows.Application.UI
         End Property
 
         <Browsable(False)> _
-        ReadOnly Property ViewName() As String Implements IView.ViewName
+        Property ViewName() As String Implements IView.ViewName
             Get
                 Return _viewName
             End Get
+            Set(ByVal Value As String)
+                _viewName = Value
+            End Set
         End Property
 
         <Browsable(False)> _
