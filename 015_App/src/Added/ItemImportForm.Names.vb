@@ -80,9 +80,8 @@ Public Module ItemImportFormNames
         query.StartAt = Math.Max(pageNumber - 1, 0) * query.RowLimit + 1
     End Sub
 
-    ''' <summary>The task's result type (032 UI enum) as the query's (032 Search enum): the same members in the same order.</summary>
-    <Extension()> Public Sub SetResultType(ByVal query As Search.Query, ByVal resultType As UI.SearchResultType)
-        query.ResultType = CType(CInt(resultType), Search.SearchResultType)
+    <Extension()> Public Sub SetResultType(ByVal query As Search.Query, ByVal resultType As Search.SearchResultType)
+        query.ResultType = resultType
     End Sub
 
     <Extension()> Public Sub SetIncludeRelevantResults(ByVal query As Search.Query, ByVal include As Boolean)
@@ -195,6 +194,43 @@ Public Module ItemImportFormNames
     <Extension()> Public Function IsHidden(ByVal field As SPField) As Boolean
         Return field.Hidden
     End Function
+
+    ' --- 032 search rule items as the search rule page reads them ---
+    <Extension()> Public Function PropertyType(ByVal condition As SubRuleInfo) As String
+        Return condition.Type
+    End Function
+
+    <Extension()> Public Function GetSearchParams(ByVal dialog As SearchTunerDialog) As SearchRules
+        Return dialog.SearchRules
+    End Function
+
+    ' --- a search result (032 SearchRequestResult) as the trial search's collector reads it ---
+    <Extension()> Public Function GetSearchResult(ByVal result As Search.SearchRequestResult) As Search.SearchRequestResult
+        Return result
+    End Function
+
+    ''' <summary>Where the result is: its address.</summary>
+    <Extension()> Public Function GetLocationUrls(ByVal result As Search.SearchRequestResult) As String
+        Return result.Path
+    End Function
+
+    ''' <summary>032's results carry no multi-valued fields: none.</summary>
+    <Extension()> Public Function GetMultipleValuefields(ByVal result As Search.SearchRequestResult) As String()
+        Return New String() {}
+    End Function
+
+    <Extension()> Public Function GetSearchCountInServer(ByVal result As Search.SearchRequestResult) As Long
+        Return result.ItemCount
+    End Function
+
+    ' --- 015 status reporter as the trial search's collector calls it ---
+    <Extension()> Public Function IsSearchWaitCancel(ByVal reporter As usynL.ProcessStatusReporter) As Boolean
+        Return reporter.IsCancelRequested
+    End Function
+
+    <Extension()> Public Sub Reset(ByVal reporter As usynL.ProcessStatusReporter)
+        reporter.ResetCancel()
+    End Sub
 
     ' --- 013 TaskSettings: the task's type and its tables of items to export ---
     <Extension()> Public Function GetObjectType(ByVal task As TaskSettings) As String

@@ -12,6 +12,11 @@ Namespace Formatting
             Return SecureStrings.ServerNameFormatter.FormatValue(value)
         End Function
 
+        ''' <summary>The same quoting under the name the search rule page calls.</summary>
+        Public Shared Function FormatValue(ByVal value As String) As String
+            Return Quote(value)
+        End Function
+
     End Class
 
 End Namespace

@@ -135,7 +135,7 @@ Namespace ItemImport
 
                 'Select the type of results to be returned for this search query
                 Select Case _taskSettings.SearchRuleSettings.SearchResultsType
-                    Case UI.SearchResultType.People
+                    Case Search.SearchResultType.People
                         'Search scope
                         If _taskSettings.SearchRuleSettings.SearchEnumeration <> SearchEnumerationLevel.None Then
                             If Not String.IsNullOrEmpty(_refinerText) Then

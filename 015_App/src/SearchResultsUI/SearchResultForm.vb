@@ -1,5 +1,9 @@
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.SharePoint.Remoting.Search
+Imports ICollector = Pelvera.SharePoint.Remoting.Search.ISearchCollectRequest
+Imports RemoteResult = Pelvera.SharePoint.Remoting.RequestManagement.RequestResult
+Imports QueryInfo = Pelvera.SharePoint.Remoting.Search.Query
+Imports CollectResult = Pelvera.SharePoint.Remoting.Search.SearchRequestResult
 
 Namespace SearchResultsUI
 Partial Public Class SearchResultForm

@@ -3,6 +3,8 @@ Imports usynL
 Imports Pelvera.SharePoint.Remoting.UI
 Imports Pelvera.SharePoint.Remoting.Search
 Imports Pelvera.SPListX.Exporting.Model
+Imports SearchResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType
+Imports PropertyComeFrom = Pelvera.SharePoint.Remoting.UI.PropertyComeFrom
 
 
 Namespace App.Export.Forms
@@ -157,7 +159,7 @@ Friend Class SearchRulePage
         MyBase.Save()
         objSearchParams.Rules.Clear()
         objSearchParams.PropertyCollection.Clear()
-        For Each item As SearchRuleModels.SearchRuleItem In RulesList.Items
+        For Each item As RuleInfo In RulesList.Items
             Dim rule As New Pelvera.SharePoint.Remoting.UI.Rules(item.DisplayRule, item.InternalRule)
             If item.SubRule IsNot Nothing Then
                 rule.subRules = New SubRules(item.SubRule.DisplayName, item.SubRule.InternalName, item.SubRule.RuleOperator, item.SubRule.Value, item.SubRule.PropertyType, item.SubRule.Relation)
@@ -292,12 +294,12 @@ Friend Class SearchRulePage
         If (RulesList.Items.Count = 0) Then
             SwitchControls(False)
         End If
-        Dim IterationRule As SearchRuleModels.SearchRuleItem
+        Dim IterationRule As RuleInfo
 
         For Each objrule As Pelvera.SharePoint.Remoting.UI.Rules In objSearchParams.Rules
-            IterationRule = New SearchRuleModels.SearchRuleItem(objrule.DisplayRule, objrule.InternalRule)
+            IterationRule = New RuleInfo(objrule.DisplayRule, objrule.InternalRule)
             If objrule.subRules IsNot Nothing Then
-                IterationRule.SubRule = New SearchRuleModels.RuleCondition(objrule.subRules.DisplayName, objrule.subRules.InternalName, objrule.subRules.RuleOperator, objrule.subRules.Value, objrule.subRules.type, objrule.subRules.Relation)
+                IterationRule.SubRule = New SubRuleInfo(objrule.subRules.DisplayName, objrule.subRules.InternalName, objrule.subRules.RuleOperator, objrule.subRules.Value, objrule.subRules.type, objrule.subRules.Relation)
             End If
             RulesList.Items.Add(IterationRule)
             index += 1
@@ -546,14 +548,14 @@ Friend Class SearchRulePage
                 RulesList.Items.RemoveAt(selectedItemIndex)
             End If
             If RulesList.Items.Count > 0 Then
-                Dim rule As SearchRuleModels.SearchRuleItem
+                Dim rule As RuleInfo
                 Dim selectedIndex = RulesList.SelectedItem
                 If selectedIndex IsNot Nothing Then
                     rules.RemoveAt(RulesList.Items(selectedIndex))
                 End If
 
                 'set second(first) rule  to first item in the list
-                rule = CType(RulesList.Items(0), SearchRuleModels.SearchRuleItem)
+                rule = CType(RulesList.Items(0), RuleInfo)
                 ' The cut lengths 4, 4, 3 and 2 assume that strNot, stror, strand1 and stror1 have
                 ' that many leading characters. Changing any of those FinalStr values needs a
                 ' matching change here.
@@ -598,7 +600,7 @@ Friend Class SearchRulePage
     ''' parameters.
     ''' </summary>
     Private Sub OptionsButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OptionsButton.Click
-        Dim options As New SearchRuleModels.OptionsForm(FinalStr.Options_D, objSearchParams)
+        Dim options As New SearchTunerDialog(FinalStr.Options_D, objSearchParams)
         If options.ShowDialog = Windows.Forms.DialogResult.OK Then
             objSearchParams = options.GetSearchParams()
         End If
@@ -655,7 +657,7 @@ Friend Class SearchRulePage
         ' Starts at index 1 because the first rule carries no connective. RemoveAt followed by
         ' Insert puts the changed object back so the list box shows the rewritten text.
         For loopIndex As Integer = 1 To RulesList.Items.Count - 1
-            Dim rule As SearchRuleModels.SearchRuleItem = CType(RulesList.Items(loopIndex), SearchRuleModels.SearchRuleItem)
+            Dim rule As RuleInfo = CType(RulesList.Items(loopIndex), RuleInfo)
             Dim strRuleCriteria = rule.InternalRule.TrimStart
             If strRuleCriteria.StartsWith(FinalStr.strand1, StringComparison.InvariantCultureIgnoreCase) Then
                 rule.InternalRule = rule.InternalRule.Replace(FinalStr.strand1, op)
@@ -680,8 +682,8 @@ Friend Class SearchRulePage
         Dim name As String = String.Empty
         Dim pInfo As PropertyInfo
         Dim Criteria As String = String.Empty
-        Dim FilterItem As SearchRuleModels.SearchRuleItem = Nothing
-        Dim searchrule As SearchRuleModels.RuleCondition = Nothing
+        Dim FilterItem As RuleInfo = Nothing
+        Dim searchrule As SubRuleInfo = Nothing
         Dim criteria1 As String
 
         Try
@@ -696,7 +698,7 @@ Friend Class SearchRulePage
             If pInfo.PropertyFrom = PropertyComeFrom.MetadataColumn Then
                 searchrule = Nothing
                 If Not String.IsNullOrEmpty(pInfo.PropertyInternalName) Then
-                    searchrule = New SearchRuleModels.RuleCondition(pInfo.PropertyDisplayName, pInfo.PropertyInternalName, OperatorComboBox.Text, criteria1, pInfo.PropertyType, ConStr)
+                    searchrule = New SubRuleInfo(pInfo.PropertyDisplayName, pInfo.PropertyInternalName, OperatorComboBox.Text, criteria1, pInfo.PropertyType, ConStr)
                 End If
             End If
             'condition if operator isequal to
@@ -716,7 +718,7 @@ Friend Class SearchRulePage
                 Criteria = String.Format(FinalStr.CriteriaFormat, ConStr, pInfo.ToString(), OperatorComboBox.Text, Formatting.ValueFormatter.FormatValue(criteria1))
             End If
 
-            FilterItem = New SearchRuleModels.SearchRuleItem(Criteria, name)
+            FilterItem = New RuleInfo(Criteria, name)
             FilterItem.SubRule = searchrule
             SwitchControls(True)
 

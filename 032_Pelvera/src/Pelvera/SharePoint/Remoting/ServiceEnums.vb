@@ -197,6 +197,32 @@ Namespace Pelvera.SharePoint.Remoting.Search
         SiteManagement
         Surveys
         WebPages
+        ' The names 015's search rule page offers (result sources of the newer servers): those with a type above
+        ' under its name, the others values of their own.
+        Crawl = AllResults
+        Document = AllDocuments
+        Word = WordDocuments
+        Excel = ExcelDocuments
+        PowerPoint = PowerPointPresentation
+        Image = Pictures
+        ' 015's items editor names the contacts' results People.
+        People = Contacts
+        Grouped = 35
+        High
+        Sponsored
+        Top
+        Article
+        File
+        Visio
+        OneNote
+        Video
+        Text
+        Json
+        pdf
+        Data
+        xml
+        TIFF
+        Mypage
     End Enum
 
 End Namespace
@@ -254,6 +280,9 @@ Namespace Pelvera.SharePoint.Remoting.UI
     Public Enum PropertyComeFrom
         SharePointSystemFields = 0
         UserDefinedFields
+        ' 015's search rule page: a column of the task's metadata file, and a SharePoint property (a system field).
+        MetadataColumn
+        SharePointProperty = SharePointSystemFields
     End Enum
 
     Public Enum FieldComeFrom

@@ -6,6 +6,9 @@ Namespace Pelvera.SharePoint.Remoting.UI
 	Public Enum SearchMethod
 		Regular = 0
 		FAST = 1
+		' 015's search rule page names them so.
+		ContentSearch = Regular
+		FastSearch = FAST
 	End Enum
 
 End Namespace

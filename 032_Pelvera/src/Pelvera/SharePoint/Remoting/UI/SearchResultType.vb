@@ -27,8 +27,6 @@ Namespace Pelvera.SharePoint.Remoting.UI
         Tasks
         ProjectTasks
         AllResults
-        ' 015's items editor names the contacts' results People.
-        People = Contacts
     End Enum
 
 End Namespace

@@ -61,7 +61,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
 		''' from loading.
 		''' </summary>
 		<XmlAttribute()> _
-		Public SearchResultsType As SearchResultType
+		Public SearchResultsType As Search.SearchResultType
 		<XmlAttribute()> _
 		Public AndFilter As Boolean
 		<XmlAttribute()> _
