@@ -104,6 +104,10 @@ Namespace AppEnvironment
         Public Shared Sub InhibitRedraw(ByVal windowHandle As IntPtr)
             SetActiveHandle(windowHandle)
         End Sub
+        ''' <summary>The same lock under the name the search export page calls.</summary>
+        Public Shared Sub LockWindowUpdate(ByVal windowHandle As IntPtr)
+            SetActiveHandle(windowHandle)
+        End Sub
         ''' <summary>The same lock under the name the export-items page calls.</summary>
         Public Shared Sub SetOwnerHandle(ByVal windowHandle As IntPtr)
             SetActiveHandle(windowHandle)

@@ -131,6 +131,41 @@ Public Class SharePointTreeView
         Reload(TryCast(node, SPTreeNode))
     End Sub
 
+    ' The search address dialog's (ItemImport.SearchUrlForm) names: its designer's settings and its loader.
+    Public Property EnableContextMenu As Boolean
+    Public Property FilterFields As SPTreeNodeType
+    Public Property LoadOnDemand As Boolean
+    Public Property ShowListItemsOnly As Boolean
+    Public Property UseSearchMode As Boolean
+    Public Property pSearchCriteria As Object
+    Public Property SPObjectModel As Object
+    Public Property webProxy As Object
+
+    ''' <summary>The web the tree starts at (its id).</summary>
+    Public Property RootWebId As Guid
+
+    Public Property WebID As Guid
+        Get
+            Return RootWebId
+        End Get
+        Set(ByVal value As Guid)
+            RootWebId = value
+        End Set
+    End Property
+
+    Public Property SearchServer As Search.SearchServiceType
+        Get
+            Return SearchServiceType
+        End Get
+        Set(ByVal value As Search.SearchServiceType)
+            SearchServiceType = value
+        End Set
+    End Property
+
+    Public Sub ReadOptimizedLoadData()
+        Load()
+    End Sub
+
 End Class
 
 ''' <summary>The items of the selected node (032 SPListView).</summary>

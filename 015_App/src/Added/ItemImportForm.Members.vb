@@ -56,7 +56,7 @@ Partial Public Class ItemImportForm
             Next
         End If
         For Each node As UI.SPTreeNode In nodes
-            Me.Invoke(addItem, node.Url, node.Text, _lastExportFolder, App.Strings.StringTable.DecodeAt48654Len42(), CInt(node.Type), String.Empty)
+            Me.Invoke(addItem, node.AbsoluteUrl, node.Text, _lastExportFolder, App.Strings.StringTable.DecodeAt48654Len42(), CInt(node.Type), String.Empty)
         Next
     End Sub
 

@@ -23,9 +23,17 @@ Public Module ItemImportFormNames
         Return node.AbsoluteUrl
     End Function
 
+    <Extension()> Public Function NodeUrl(ByVal node As SPTreeNode) As String
+        Return node.AbsoluteUrl
+    End Function
+
     ' --- 032 SPWeb: the connected site ---
     <Extension()> Public Function GetSiteUrl(ByVal web As SPWeb) As String
         Return web.Url
+    End Function
+
+    <Extension()> Public Function WebId(ByVal web As SPWeb) As Guid
+        Return web.ID
     End Function
 
     <Extension()> Public Function SiteUrl(ByVal web As SPWeb) As String
@@ -149,6 +157,11 @@ Public Module ItemImportFormNames
         Return manager.Soap
     End Function
 
+    ''' <summary>The search address dialog's connection (HttpRequestManager.Connect with its status reporter).</summary>
+    <Extension()> Public Function ConnectToSPSite(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProcessStatusReporter) As SPWeb
+        Return manager.Connect(url, fileUrl)
+    End Function
+
     ''' <summary>Connects with the items editor's status reporter (its own messages show; the connection reports none).</summary>
     <Extension()> Public Function Connect(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProcessStatusReporter) As SPWeb
         Return manager.Connect(url, fileUrl)
@@ -250,6 +263,11 @@ Public Module ItemImportFormNames
         Return task.ExportItems
     End Function
 
+    ''' <summary>The search export page's name for the task's items to export.</summary>
+    <Extension()> Public Function GetContent(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
     <Extension()> Public Function SourceFieldsDataSet(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function
@@ -278,6 +296,10 @@ Public Module ItemImportFormNames
     ' --- 013 ItemSource ---
     <Extension()> Public Sub RemoveFile(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As Object, ByVal location As Object)
         items.DeleteRow(CStr(itemId), CStr(location))
+    End Sub
+
+    <Extension()> Public Sub RemoveRowForFileSystem(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String)
+        items.DeleteRow(itemId, location)
     End Sub
 
     ''' <summary>Gives the item a new export location (the editor's change-location).</summary>
@@ -311,6 +333,11 @@ Public Module ItemImportFormNames
         Return e.GetStatusKey()
     End Function
 
+    ''' <summary>The key of the work the status dialog runs (027's usynL.ProgressEventArgs: its process name).</summary>
+    <Extension()> Public Function GetProcessUniqueIdentifier(ByVal e As usynL.ProgressEventArgs) As String
+        Return e.ProcessName
+    End Function
+
 End Module
 
 ''' <summary>The address of the web that holds a page (032 SPSite.GetWebUrl).</summary>
@@ -333,6 +360,11 @@ Public NotInheritable Class AppConfiguration
 
     Public Shared Function GetApplicationName() As String
         Return ApplicationInfo.ProductName
+    End Function
+
+    ''' <summary>What the search address dialog hands to the request manager in the same place (the program's name).</summary>
+    Public Shared Function GetCurrentSTSCredentials() As String
+        Return GetApplicationName()
     End Function
 
 End Class
@@ -440,6 +472,19 @@ Namespace ConfigHelpers
 
         Public Shared Function GetCurrentNetworkCredential() As NetworkCredential
             Return CredentialCache.DefaultNetworkCredentials
+        End Function
+
+        ' The search address dialog's names for the same.
+        Public Shared Function IsExistDomainUserName(ByVal userName As String) As Boolean
+            Return IsTrialUserAdded(userName)
+        End Function
+
+        Public Shared Function GetCurrentCredentialUserString() As String
+            Return GetEncryptedCurrentSignedInUserName()
+        End Function
+
+        Public Shared Function GetCurrentCredential() As NetworkCredential
+            Return GetCurrentNetworkCredential()
         End Function
 
     End Class
@@ -576,6 +621,124 @@ Namespace ActivityReports
 
         ''' <summary>The field whose value tags the item's folders (kept as the page gives it).</summary>
         Public Property FolderTag As String
+
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The status updater under the search export page's names (its work event, title, running bar, parent).</summary>
+    Partial Public Class StatusUpdater
+
+        Public Event StatusUpdateCanceled(ByVal sender As Object, ByVal e As ProgressEventArgs)
+
+        Public Sub SetTitle(ByVal statusText As String)
+            UpdateStatus(statusText)
+        End Sub
+
+        Public WriteOnly Property ReportIndeterminedProgress As Boolean
+            Set(ByVal value As Boolean)
+                ProgressMarquee = value
+            End Set
+        End Property
+
+        ''' <summary>Shows the status dialog over the owner and raises StatusUpdateCanceled with the key on its worker.</summary>
+        Public Sub AddOrRemove(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        ''' <summary>The status dialog, the owner of the messages shown while it runs.</summary>
+        Public Function GetParentWin32Win32Handle() As IWin32Window
+            Return Dialog
+        End Function
+
+        Private Sub OnAddOrRemove(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent StatusUpdateCanceled(sender, New ProgressEventArgs(e.Key, e.Argument))
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The status reporter under the search address dialog's names (its work event, busy flag, text, progress area).</summary>
+    Partial Public Class ProcessStatusReporter
+
+        Public Event DoSomeProcess(ByVal sender As Object, ByVal e As ActionEventArgs)
+
+        Public WriteOnly Property DatasInProcess As Boolean
+            Set(ByVal value As Boolean)
+                ProgressMarquee = value
+            End Set
+        End Property
+
+        Public WriteOnly Property ProcessText As String
+            Set(ByVal value As String)
+                UpdateStatus(value)
+            End Set
+        End Property
+
+        Public WriteOnly Property ProgressAreaVisible As Boolean
+            Set(ByVal value As Boolean)
+                ProgressVisible = value
+            End Set
+        End Property
+
+        Public Sub PerformTask(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Private Sub OnPerformTask(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent DoSomeProcess(sender, New ActionEventArgs(e.Key))
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace ItemImport
+
+    Partial Public Class SearchUrlForm
+
+        ''' <summary>The site connector and the connected web of the search address dialog.</summary>
+        Private oProvider As ITreeViewEventHandler
+        Private PSearchcriteria As Pelvera.SharePoint.Remoting.SPWeb
+
+    End Class
+
+End Namespace
+
+Namespace AppEnvironment
+
+    ''' <summary>The search export page's folders: its data folder (where the favorites are kept) and the program's folder.</summary>
+    Partial Public Class AppPaths
+
+        Public Shared Function DataPath() As String
+            Return ConfigHelpers.AppDataPaths.GetLocalStoragePath()
+        End Function
+
+        Public Shared Function InstallPath() As String
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace SettingsStorage
+
+    ''' <summary>The search export page's names for the XML settings store.</summary>
+    Partial Public Class SettingsFileStore(Of T As Class)
+
+        Public Shared Function DeserializeFromXmlFile(ByVal filePath As String) As T
+            Return LoadFromXml(filePath)
+        End Function
+
+        Public Shared Sub SerializeToXmlFile(ByVal settings As T, ByVal filePath As String)
+            SaveToXml(settings, filePath)
+        End Sub
 
     End Class
 

@@ -30,7 +30,7 @@ Public Class SearchUrlForm
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        Dim selectedNode = CType(Me.SourceTreeView.SelectedNode, SourceTreeNode)
+        Dim selectedNode = CType(Me.SourceTreeView.SelectedNode, SPTreeNode)
 
         If selectedNode IsNot Nothing Then
             searchUrl = selectedNode.NodeUrl.TrimEnd("/"c)
@@ -114,7 +114,7 @@ Public Class SearchUrlForm
 
     Private Sub ExpandFirstNode(ByVal oSPTree As SharePointTreeView)
         If oSPTree IsNot Nothing Then
-            Dim sptn As SourceTreeNode = Nothing
+            Dim sptn As SPTreeNode = Nothing
             Try
                 ' Nodes(0) throws on an empty tree. The catch below logs it instead of failing the
                 ' search.
@@ -170,7 +170,7 @@ Public Class SearchUrlForm
 
     Private Sub SourceTreeView_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SourceTreeView.KeyDown
         If e.KeyCode = Keys.Enter Then
-            Dim selectedNode = CType(Me.SourceTreeView.SelectedNode, SourceTreeNode)
+            Dim selectedNode = CType(Me.SourceTreeView.SelectedNode, SPTreeNode)
 
             If selectedNode IsNot Nothing Then
                 ' Unlike OK, Enter closes only when a node is selected.

@@ -200,7 +200,7 @@ Namespace App.Export.Forms
                 ' These run in Finally, so the navigator is flagged dirty and settings are saved
                 ' even if an earlier step threw.
                 Me.Navigator.IsDirty = True
-                SaveSettings()
+                SaveFavoriteSettings()
                 MyBase.Save()
             End Try
         End Sub
@@ -534,7 +534,7 @@ Namespace App.Export.Forms
                 TaskSettings.GetContent().ContentTable.AcceptChanges()
             End If
 
-            Dim sharefolderSelectionDialog As SearchUrlDialog = New SearchUrlDialog(Me.URLTextBox.Text, Me.TaskSettings)
+            Dim sharefolderSelectionDialog As ItemImport.SearchUrlForm = New ItemImport.SearchUrlForm(Me.URLTextBox.Text, Me.TaskSettings)
 
             If sharefolderSelectionDialog.ShowDialog() = DialogResult.OK Then
                 Me.URLTextBox.Text = sharefolderSelectionDialog.SelectedSearchUrl
@@ -611,11 +611,11 @@ Namespace App.Export.Forms
         End Sub
 
         Private Sub EditQueryButton_Click()
-            SaveSettings()
+            SaveFavoriteSettings()
             Try
                 TaskSettings.SearchOptions.SearchBy = SearchOptions.SearchOptionsType.Url
 
-                Dim wndSharePointListQuery As ExportTaskEditor = New ExportTaskEditor()
+                Dim wndSharePointListQuery As ItemImport.ItemImportForm = New ItemImport.ItemImportForm()
                 wndSharePointListQuery.TaskSettings = Me.TaskSettings
                 ' The dialog is modal and the page can be disposed while it is open, so the grid
                 ' is checked before rebinding.

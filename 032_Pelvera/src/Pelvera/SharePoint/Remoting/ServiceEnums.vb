@@ -153,6 +153,7 @@ Namespace Pelvera.SharePoint.Remoting.Search
         SharepointServer2010Search = EnterpriseSearch
         WindowsServer2008Search = StandardSearch
         SharePointSearch = StandardSearch
+        SharePoint = StandardSearch
         [Default] = FASTSearch
     End Enum
 

@@ -27,7 +27,9 @@ namespace Pelvera.SPListX.Exporting.Model
             FileContents = BrowseMode,
 
             // The engine ListExporter's search by a site query (its batch settings decide the file names).
-            SPSiteSyntax
+            SPSiteSyntax,
+            // 015's search export page: the SharePoint objects added to the task's items by their addresses.
+            Url
 
         }
 
