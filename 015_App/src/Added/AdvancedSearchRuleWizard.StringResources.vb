@@ -460,5 +460,8 @@ Friend NotInheritable Class StringResources
         Return NameOf(һ)
     End Function
 
+    Friend Shared Function ªσ() As String
+        Return NameOf(ªσ)
+    End Function
 End Class
 End Namespace

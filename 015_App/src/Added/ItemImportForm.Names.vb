@@ -245,6 +245,15 @@ Public Module ItemImportFormNames
         reporter.ResetCancel()
     End Sub
 
+    ' --- 032 search rules as the advanced search rule page names them (013's SearchRuleSettings version) ---
+    <Extension()> Public Function SearchRules(ByVal settings As SearchRules) As List(Of Rules)
+        Return settings.Rules
+    End Function
+
+    <Extension()> Public Function [Operator](ByVal subRule As SubRules) As String
+        Return subRule.RuleOperator
+    End Function
+
     ' --- 013 TaskSettings: the task's type and its tables of items to export ---
     <Extension()> Public Function GetObjectType(ByVal task As TaskSettings) As String
         Return task.GetExportMode()
@@ -385,28 +394,6 @@ Namespace __nb8ba5f829a2381c1265c2bf9
 
 End Namespace
 
-Namespace ItemImport
-
-    ''' <summary>The credentials the trial search runs with (the items editor's signed-in user).</summary>
-    Public NotInheritable Class SearchForm
-
-        Private Sub New()
-        End Sub
-
-        Public Shared Property Credentials As ICredentials
-
-        Public Shared Property SearchCredentials As ICredentials
-            Get
-                Return Credentials
-            End Get
-            Set(ByVal value As ICredentials)
-                Credentials = value
-            End Set
-        End Property
-
-    End Class
-
-End Namespace
 
 Namespace ConfigHelpers
 

@@ -1,4 +1,7 @@
 Imports Pelvera.SPListX.Exporting.Model
+Imports SearchRuleSettings = Pelvera.SharePoint.Remoting.UI.SearchRules
+Imports ExportRules = Pelvera.SharePoint.Remoting.UI.Rules
+Imports MetadataSubRules = Pelvera.SharePoint.Remoting.UI.SubRules
 
 Namespace AdvancedSearchRuleWizard
     Partial Friend Class AdvancedSearchRulePage
@@ -147,49 +150,49 @@ Namespace AdvancedSearchRuleWizard
         ''' </summary>
         Private Sub Manage_ListResultType(ByVal searchRuleSettings As SearchRuleSettings)
             Select Case searchRuleSettings.SearchResultsType
-                Case SearchRuleSettings.SearchResultType.ContentTypeSearch
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.ContentTypeSearch
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªЭ()
-                Case SearchRuleSettings.SearchResultType.CustomCondition
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.CustomCondition
                     Me.ResultTypeComboBox.SelectedItem = StringResources.cqt()
-                Case SearchRuleSettings.SearchResultType.TitleSearch
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.TitleSearch
                     Me.ResultTypeComboBox.SelectedItem = StringResources.eay()
-                Case SearchRuleSettings.SearchResultType.AddedSearch
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.AddedSearch
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ebb()
-                Case SearchRuleSettings.SearchResultType.ModifiedSearch
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.ModifiedSearch
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ebd()
-                Case SearchRuleSettings.SearchResultType.ModificationById
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.ModificationById
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ebg()
-                Case SearchRuleSettings.SearchResultType.SharedWith
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.SharedWith
                     Me.ResultTypeComboBox.SelectedItem = StringResources.eau()
-                Case SearchRuleSettings.SearchResultType.CheckedOutTo
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.CheckedOutTo
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªб()
-                Case SearchRuleSettings.SearchResultType.Approval
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Approval
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªЯ()
-                Case SearchRuleSettings.SearchResultType.Createdby
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Createdby
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªг()
-                Case SearchRuleSettings.SearchResultType.Modifiedby
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Modifiedby
                     Me.ResultTypeComboBox.SelectedItem = StringResources.eat()
-                Case SearchRuleSettings.SearchResultType.CheckedoutBy
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.CheckedoutBy
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªв()
-                Case SearchRuleSettings.SearchResultType.Audience
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Audience
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªд()
-                Case SearchRuleSettings.SearchResultType.AddedById
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.AddedById
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ebl()
-                Case SearchRuleSettings.SearchResultType.AllVersionsSearch
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.AllVersionsSearch
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªª()
-                Case SearchRuleSettings.SearchResultType.ReadableString
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.ReadableString
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªа()
-                Case SearchRuleSettings.SearchResultType.ReadableStringandType
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.ReadableStringandType
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ebi()
-                Case SearchRuleSettings.SearchResultType.Path
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Path
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªе()
-                Case SearchRuleSettings.SearchResultType.ContentClassSearch
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.ContentClassSearch
                     Me.ResultTypeComboBox.SelectedItem = StringResources.eav()
-                Case SearchRuleSettings.SearchResultType.OnlyFileExtension
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.OnlyFileExtension
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ebs()
-                Case SearchRuleSettings.SearchResultType.WorkflowInstanceId
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.WorkflowInstanceId
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ebv()
-                Case SearchRuleSettings.SearchResultType.Rank
+                Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Rank
                     Me.ResultTypeComboBox.SelectedItem = StringResources.ªЮ()
             End Select
         End Sub
@@ -485,7 +488,7 @@ Namespace AdvancedSearchRuleWizard
 #Region "Events"
 
         Private Sub AddfieldsButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddFieldsButton.Click
-            Dim chooser As New ActivityExport.ColumnSelectionDialog(Me.currentTaskSettings, True)
+            Dim chooser As New ActivityReports.ColumnPickerDialog(Me.currentTaskSettings, True)
             Dim DefaultColumns As New List(Of String)
             DefaultColumns.Add(StringResources.һ())
             DefaultColumns.Add(StringResources.ªі())
@@ -519,7 +522,7 @@ Namespace AdvancedSearchRuleWizard
             ' are therefore updated even when validation fails and no dialog opens.
             Me.Save()
             If Me.Validate() Then
-                Dim searchDialog As New SearchRuleEditor.SearchForm(Me.currentTaskSettings)
+                Dim searchDialog As New SearchResultsUI.SearchResultForm(Me.currentTaskSettings)
                 searchDialog.ShowDialog()
             End If
         End Sub
@@ -535,58 +538,58 @@ Namespace AdvancedSearchRuleWizard
             End If
         End Sub
 
-        Private Function GetDataResultType() As SearchRuleSettings.SearchResultType
+        Private Function GetDataResultType() As Pelvera.SharePoint.Remoting.Search.SearchResultType
             ' CustomCondition is the fallback when the combo box text matches no case, for example
             ' when nothing is selected.
-            Dim resultType As SearchRuleSettings.SearchResultType = SearchRuleSettings.SearchResultType.CustomCondition
+            Dim resultType As Pelvera.SharePoint.Remoting.Search.SearchResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.CustomCondition
 
             ' Each case must match an item added to ResultTypeComboBox in the designer, and must
             ' mirror Manage_ListResultType.
             Select Case Me.ResultTypeComboBox.Text
                 Case StringResources.cqt()
-                    resultType = SearchRuleSettings.SearchResultType.CustomCondition
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.CustomCondition
                 Case StringResources.ªЭ()
-                    resultType = SearchRuleSettings.SearchResultType.ContentTypeSearch
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.ContentTypeSearch
                 Case StringResources.ªЮ()
-                    resultType = SearchRuleSettings.SearchResultType.Rank
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Rank
                 Case StringResources.ªЯ()
-                    resultType = SearchRuleSettings.SearchResultType.Approval
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Approval
                 Case StringResources.ªа()
-                    resultType = SearchRuleSettings.SearchResultType.ReadableString
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.ReadableString
                 Case StringResources.ebb()
-                    resultType = SearchRuleSettings.SearchResultType.AddedSearch
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.AddedSearch
                 Case StringResources.ªб()
-                    resultType = SearchRuleSettings.SearchResultType.CheckedOutTo
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.CheckedOutTo
                 Case StringResources.ªв()
-                    resultType = SearchRuleSettings.SearchResultType.CheckedoutBy
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.CheckedoutBy
                 Case StringResources.ebl()
-                    resultType = SearchRuleSettings.SearchResultType.AddedById
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.AddedById
                 Case StringResources.eay()
-                    resultType = SearchRuleSettings.SearchResultType.TitleSearch
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.TitleSearch
                 Case StringResources.ebg()
-                    resultType = SearchRuleSettings.SearchResultType.ModificationById
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.ModificationById
                 Case StringResources.eau()
-                    resultType = SearchRuleSettings.SearchResultType.SharedWith
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.SharedWith
                 Case StringResources.ªª()
-                    resultType = SearchRuleSettings.SearchResultType.AllVersionsSearch
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.AllVersionsSearch
                 Case StringResources.ªг()
-                    resultType = SearchRuleSettings.SearchResultType.Createdby
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Createdby
                 Case StringResources.eat()
-                    resultType = SearchRuleSettings.SearchResultType.Modifiedby
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Modifiedby
                 Case StringResources.ªд()
-                    resultType = SearchRuleSettings.SearchResultType.Audience
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Audience
                 Case StringResources.ebd()
-                    resultType = SearchRuleSettings.SearchResultType.ModifiedSearch
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.ModifiedSearch
                 Case StringResources.ªе()
-                    resultType = SearchRuleSettings.SearchResultType.Path
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Path
                 Case StringResources.ebv()
-                    resultType = SearchRuleSettings.SearchResultType.WorkflowInstanceId
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.WorkflowInstanceId
                 Case StringResources.ebs()
-                    resultType = SearchRuleSettings.SearchResultType.OnlyFileExtension
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.OnlyFileExtension
                 Case StringResources.ebi()
-                    resultType = SearchRuleSettings.SearchResultType.ReadableStringandType
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.ReadableStringandType
                 Case StringResources.eav()
-                    resultType = SearchRuleSettings.SearchResultType.ContentClassSearch
+                    resultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.ContentClassSearch
             End Select
 
             Return resultType

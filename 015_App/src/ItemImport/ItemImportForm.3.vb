@@ -195,10 +195,10 @@ Partial Public Class ItemImportForm
             Me.SourcePathTextBox.ReadOnly = False
 
 
-            If SearchForm.Credentials IsNot Nothing Then
+            If SearchResultsUI.SearchResultForm.Credentials IsNot Nothing Then
                 ' DirectCast throws if the credentials are not a NetworkCredential. The rest of
                 ' the layout is then skipped and the error is logged.
-                Me._credentials = DirectCast(SearchForm.Credentials, NetworkCredential)
+                Me._credentials = DirectCast(SearchResultsUI.SearchResultForm.Credentials, NetworkCredential)
             End If
             ' When no trial-search user is set, it defaults to the Windows domain and user name
             ' joined by a string-table separator. _credentialsLoaded records that this default was

@@ -450,7 +450,7 @@ Namespace ItemImport
             LoggedOnUserDropDownButton.Text = Environment.UserDomainName & StringTable.DecodeAt8050Len2() & Environment.UserName
             ' The logged-on account is recorded so trial searches run under the same user.
             _taskSettings.SourceSite.DomainUserNameToPerformTrialSearch = LoggedOnUserDropDownButton.Text
-            SearchForm.SearchCredentials = CredentialCache.DefaultCredentials
+            SearchResultsUI.SearchResultForm.Credentials = CredentialCache.DefaultCredentials
             ConnectToSite()
         End Sub
 

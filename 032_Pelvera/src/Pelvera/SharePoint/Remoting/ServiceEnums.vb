@@ -224,6 +224,29 @@ Namespace Pelvera.SharePoint.Remoting.Search
         xml
         TIFF
         Mypage
+        ' 015's advanced search rule page's kinds (searches by a property of the items), values of their own.
+        CustomCondition
+        ContentTypeSearch
+        TitleSearch
+        AddedSearch
+        ModifiedSearch
+        ModificationById
+        SharedWith
+        CheckedOutTo
+        Approval
+        Createdby
+        Modifiedby
+        CheckedoutBy
+        Audience
+        AddedById
+        AllVersionsSearch
+        ReadableString
+        ReadableStringandType
+        Path
+        ContentClassSearch
+        OnlyFileExtension
+        WorkflowInstanceId
+        Rank
     End Enum
 
 End Namespace

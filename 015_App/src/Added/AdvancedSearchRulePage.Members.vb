@@ -1,0 +1,42 @@
+' The advanced search rule page's (AdvancedSearchRuleWizard.AdvancedSearchRulePage) members that it and its designer
+' call and no file holds: the banner texts (usynL FormView heading and description) and, after each edit or message,
+' the clearing of the page's error icons (as the other rule pages do, usynL.WizardPageBase.ClearError).
+Namespace AdvancedSearchRuleWizard
+
+Partial Friend Class AdvancedSearchRulePage
+
+    Private Sub SetTitleText(ByVal title As String)
+        SetHeading(title)
+    End Sub
+
+    Private Sub SetDescriptionText(ByVal description As String)
+        SetDescription(description)
+    End Sub
+
+    Private Sub RemoveAnyToolTip()
+        ClearError()
+    End Sub
+
+End Class
+
+End Namespace
+
+Namespace StringHelpers
+
+    ''' <summary>A value put into a search rule (the advanced search rule page): SecureStrings.ServerNameFormatter's quoted literal.</summary>
+    Public NotInheritable Class TextFormatter
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Function EncodeValue(ByVal value As String) As String
+            Return SecureStrings.ServerNameFormatter.FormatValue(value)
+        End Function
+
+        Public Shared Function EncodeWildcardValue(ByVal value As String) As String
+            Return SecureStrings.ServerNameFormatter.FormatValue(value)
+        End Function
+
+    End Class
+
+End Namespace
