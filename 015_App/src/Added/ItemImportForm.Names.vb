@@ -277,6 +277,10 @@ Public Module ItemImportFormNames
         Return task.ExportItems
     End Function
 
+    <Extension()> Public Function GetSharePointSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
     <Extension()> Public Function SourceFieldsDataSet(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function

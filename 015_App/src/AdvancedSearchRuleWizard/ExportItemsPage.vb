@@ -8,10 +8,10 @@ Public Class ExportItemsPage
     Private taskSettings As TaskSettings
 
     ' Web from which the items are exported
-    Private sourceWeb As String
+    Private sourceWeb As SourceSiteContext
 
     ' Dialog used to add or edit the items to export
-    Private exportDialog As New SearchRuleEditor.EditItemsDialog()
+    Private exportDialog As New ItemImport.ItemImportForm()
 
     ''' <summary>
     ''' Instantiates the new ExportItemsPage object
@@ -131,8 +131,8 @@ Public Class ExportItemsPage
 
             ' Navigator must be an ExportNavigator, or the cast throws; the error is only logged
             ' and the page still loads with an empty grid.
-            taskSettings = CType(Navigator, ActivityExport.ExportNavigator).TaskSettings
-            sourceWeb = CType(Navigator, ActivityExport.ExportNavigator).Web
+            taskSettings = CType(Navigator, ActivityReports.ExportNavigator).TaskSettings
+            sourceWeb = CType(Navigator, ActivityReports.ExportNavigator).Web
             exportDialog.IsDirty = True
             Cursor.Current = Cursors.WaitCursor
             ' Without this, binding would add a column for every field of the content table; only
