@@ -281,6 +281,16 @@ Public Module ItemImportFormNames
         Return task.ExportItems
     End Function
 
+    ''' <summary>The reader of the task's items sheet (013 ItemSource: pages of rows, the batch file's too).</summary>
+    <Extension()> Public Function GetPagewiseReader(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    ''' <summary>Opens the batch file's sheet and counts its rows (ItemSource.Open).</summary>
+    <Extension()> Public Function InitializeBatchInfo(ByVal items As App.ExportFilters.ItemSource, ByVal fileName As String, ByVal sheetName As String, ByRef rowCount As Long) As Boolean
+        Return items.Open(fileName, sheetName, rowCount)
+    End Function
+
     <Extension()> Public Function SourceFieldsDataSet(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function
@@ -347,6 +357,11 @@ Public Module ItemImportFormNames
     End Function
 
     ''' <summary>The key of the work the status dialog runs (027's usynL.ProgressEventArgs: its process name).</summary>
+    ''' <summary>The key of the page the paged view asks for (its Next/Back).</summary>
+    <Extension()> Public Function ButtonPressed(ByVal e As usynL.ActionEventArgs) As String
+        Return e.GetStatusKey()
+    End Function
+
     <Extension()> Public Function GetProcessUniqueIdentifier(ByVal e As usynL.ProgressEventArgs) As String
         Return e.ProcessName
     End Function
@@ -729,6 +744,65 @@ Namespace SettingsStorage
 
         Public Shared Sub SerializeToXmlFile(ByVal settings As T, ByVal filePath As String)
             SaveToXml(settings, filePath)
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The key of the work the user cancelled.</summary>
+    Public Class LoadRequestEventArgs
+        Inherits EventArgs
+
+        Public Sub New(ByVal key As String)
+            Me.Key = key
+        End Sub
+
+        Public ReadOnly Property Key As String
+
+    End Class
+
+    ''' <summary>The status reporter under the paged view's names (PagedExportForm): its work and cancel events, abort button, messages.</summary>
+    Partial Public Class ProcessStatusReporter
+
+        Public Event WorkPerformed(ByVal sender As Object, ByVal e As ActionEventArgs)
+        Public Event UserCancelled(ByVal sender As Object, ByVal e As LoadRequestEventArgs)
+
+        ''' <summary>Shows the status dialog over the owner and raises WorkPerformed with the key on its worker.</summary>
+        Public Overloads Sub UpdateStatus(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Public Sub EnableAbort(ByVal enabled As Boolean)
+            CancelEnabled = enabled
+        End Sub
+
+        Public Sub ShowAbortButton(ByVal visible As Boolean)
+            CancelEnabled = visible
+        End Sub
+
+        Public Sub AddMessage(ByVal statusText As String, ByVal percentage As Integer)
+            UpdateStatus(statusText, percentage)
+        End Sub
+
+        Public Function GetParent() As Form
+            Return Dialog
+        End Function
+
+        Public ReadOnly Property IsWorkCanceled As Boolean
+            Get
+                Return IsCancelRequested
+            End Get
+        End Property
+
+        Private Sub OnWorkPerformed(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent WorkPerformed(sender, New ActionEventArgs(e.Key))
+        End Sub
+
+        Private Sub OnWorkFinished(ByVal sender As Object, ByVal e As FinishedEventArgs) Handles Me.Finished
+            If IsCancelRequested Then RaiseEvent UserCancelled(sender, New LoadRequestEventArgs(e.Key))
         End Sub
 
     End Class

@@ -15,6 +15,13 @@ Namespace Logging
             Return Diagnostics.LogProvider.eWkNW()
         End Function
 
+        ''' <summary>The same under the batch page's name.</summary>
+        Public Shared ReadOnly Property Instance As Diagnostics.LogProvider
+            Get
+                Return GetInstance()
+            End Get
+        End Property
+
     End Class
 
 End Namespace

@@ -6,6 +6,7 @@ Imports System.Net
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports AppCore
 Imports Logging
+Imports CredentialStore = ConfigHelpers.CredentialStore
 
 Namespace AdvancedSearchRuleWizard
 Partial Public Class BatchExportPage2
@@ -230,7 +231,7 @@ Partial Public Class BatchExportPage2
     End Sub
 
     Private Sub cmdViewExtractedMetadata_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdViewExtractedMetadata.Click
-        Dim metadataViewer As New SearchRuleEditor.MetadataViewerDialog()
+        Dim metadataViewer As New ItemImport.PagedExportForm()
 
         ' BatchOptions are set before GetPagewiseReader is called.
         taskSettings.BatchOptions.BatchFileName = txtFileName.Text.ToLower()
@@ -258,7 +259,7 @@ Partial Public Class BatchExportPage2
     ''' </summary>
     Private Sub ProfileBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProfileBrowseButton.Click
         Dim selectedItemText As String
-        Dim browser As New SearchRuleEditor.ProfileBrowserDialog()
+        Dim browser As New ItemImport.ProfileManagerForm()
         browser.ShowDialog(Me)
         selectedItemText = ProfileList.Text
         FillUserProfilesToComboList()
@@ -293,7 +294,7 @@ Partial Public Class BatchExportPage2
     Public Overrides Sub Load()
         Try
             NativeMethods.LockWindowUpdate(Me.Handle)
-            Me.taskSettings = CType(Me.Navigator, ActivityExport.ExportNavigator).TaskSettings
+            Me.taskSettings = CType(Me.Navigator, ActivityReports.ExportNavigator).TaskSettings
             ' This raises txtBatchFile_TextChanged, so the sheet check below sees the list freshly
             ' read from this file.
             Me.txtFileName.Text = Me.taskSettings.BatchOptions.BatchFileName

@@ -152,7 +152,7 @@ Public Class PagedExportForm
         If TaskType = StringTable.GetExportTaskType() Then
             ' Settings are restored only for export tasks. Other task types use a fresh
             ' TaskSettings object, and its FileOptions are read below.
-            exportTaskSetting = SettingsFileStore(Of Pelvera.SPListX.Exporting.Model.TaskSettings).RestoreTaskSettings(Pelvera.SPListX.TaskBase.GetFileName(innersettingname))
+            exportTaskSetting = SettingsFileStore(Of Pelvera.SPListX.Exporting.Model.TaskSettings).RestoreTaskSettings(Pelvera.SPListX.TaskBase.BuildSettingsPath(innersettingname))
         End If
         Try
 

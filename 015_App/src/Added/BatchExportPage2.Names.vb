@@ -1,0 +1,62 @@
+' The batch file page's (AdvancedSearchRuleWizard.BatchExportPage2) names that no file holds: the sign-in it offers for
+' the batch file (IMetadataFileView, which the page implements) and the status dialog it validates the file behind
+' (017's status dialog controller under the names the page calls).
+Namespace usynL
+
+    ''' <summary>The account a metadata/batch file page reads its file with.</summary>
+    Public Interface IMetadataFileView
+        ReadOnly Property UserName As String
+        ReadOnly Property DomainName As String
+        ReadOnly Property Password As Integer
+    End Interface
+
+    ''' <summary>The key and argument of the work the batch page's status dialog runs.</summary>
+    Public Class ProcessStatusArgs
+        Inherits EventArgs
+
+        Public Sub New(ByVal key As String, ByVal argument As Object)
+            Me.Key = key
+            Me.Argument = argument
+        End Sub
+
+        Public ReadOnly Property Key As String
+        Public ReadOnly Property Argument As Object
+
+    End Class
+
+    ''' <summary>Runs the page's work behind the status dialog, raised as UserAction on its worker.</summary>
+    Public Class ProcessStatusUpdater
+        Inherits StatusDialogController
+
+        Public Event UserAction(ByVal sender As Object, ByVal e As ProcessStatusArgs)
+
+        Public Sub New(ByVal supportsCancel As Boolean)
+            MyBase.New(supportsCancel)
+        End Sub
+
+        Public Sub ExecuteAsyncAction(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Public Sub SetStatusMessage(ByVal statusText As String)
+            UpdateStatus(statusText)
+        End Sub
+
+        Public Sub SetCanClose(ByVal canClose As Boolean)
+            CancelEnabled = canClose
+        End Sub
+
+        ''' <summary>The status dialog, the owner of the messages shown while it runs.</summary>
+        Public ReadOnly Property Owner As IWin32Window
+            Get
+                Return Dialog
+            End Get
+        End Property
+
+        Private Sub OnUserAction(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent UserAction(sender, New ProcessStatusArgs(e.Key, e.Argument))
+        End Sub
+
+    End Class
+
+End Namespace
