@@ -23,7 +23,7 @@ End Namespace
 
 Namespace StringHelpers
 
-    ''' <summary>A value put into a search rule (the advanced search rule page): SecureStrings.ServerNameFormatter's quoted literal.</summary>
+    ''' <summary>A value put into a search rule (the advanced search rule page, the search rule editor): SecureStrings.ServerNameFormatter's quoted literal.</summary>
     Public NotInheritable Class TextFormatter
 
         Private Sub New()
@@ -34,6 +34,15 @@ Namespace StringHelpers
         End Function
 
         Public Shared Function EncodeWildcardValue(ByVal value As String) As String
+            Return SecureStrings.ServerNameFormatter.FormatValue(value)
+        End Function
+
+        ' The search rule editor's names for the same quoting.
+        Public Shared Function CreateSearchQueryEQUALCondition(ByVal value As String) As String
+            Return SecureStrings.ServerNameFormatter.FormatValue(value)
+        End Function
+
+        Public Shared Function CreateSearchQueryContainCondition(ByVal value As String) As String
             Return SecureStrings.ServerNameFormatter.FormatValue(value)
         End Function
 

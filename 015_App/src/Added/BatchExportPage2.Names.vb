@@ -1,6 +1,7 @@
-' The batch file page's (AdvancedSearchRuleWizard.BatchExportPage2) names that no file holds: the sign-in it offers for
-' the batch file (IMetadataFileView, which the page implements) and the status dialog it validates the file behind
-' (017's status dialog controller under the names the page calls).
+' The batch file page's (AdvancedSearchRuleWizard.BatchExportPage2) and the search rule editor's
+' (SearchRuleEditor.SearchRuleForm) names that no file holds: the sign-in the batch page offers for its file
+' (IMetadataFileView, which the page implements) and the status dialog both run their work behind (017's status
+' dialog controller under the names they call).
 Namespace usynL
 
     ''' <summary>The account a metadata/batch file page reads its file with.</summary>
@@ -22,6 +23,13 @@ Namespace usynL
         Public ReadOnly Property Key As String
         Public ReadOnly Property Argument As Object
 
+        ''' <summary>The key of the work (the search rule editor's name).</summary>
+        Public ReadOnly Property Message As String
+            Get
+                Return Key
+            End Get
+        End Property
+
     End Class
 
     ''' <summary>Runs the page's work behind the status dialog, raised as UserAction on its worker.</summary>
@@ -29,6 +37,7 @@ Namespace usynL
         Inherits StatusDialogController
 
         Public Event UserAction(ByVal sender As Object, ByVal e As ProcessStatusArgs)
+        Public Event StatusChanged(ByVal sender As Object, ByVal e As ProcessStatusArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
@@ -47,6 +56,19 @@ Namespace usynL
         End Sub
 
         ''' <summary>The status dialog, the owner of the messages shown while it runs.</summary>
+        ' The search rule editor's names.
+        Public Sub UpdateLog(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Public Sub HandleLogout(ByVal canClose As Boolean)
+            CancelEnabled = canClose
+        End Sub
+
+        Public Sub LogStatus(ByVal statusText As String, ByVal percentage As Integer)
+            UpdateStatus(statusText, percentage)
+        End Sub
+
         Public ReadOnly Property Owner As IWin32Window
             Get
                 Return Dialog
@@ -54,7 +76,9 @@ Namespace usynL
         End Property
 
         Private Sub OnUserAction(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
-            RaiseEvent UserAction(sender, New ProcessStatusArgs(e.Key, e.Argument))
+            Dim args As New ProcessStatusArgs(e.Key, e.Argument)
+            RaiseEvent UserAction(sender, args)
+            RaiseEvent StatusChanged(sender, args)
         End Sub
 
     End Class

@@ -1,6 +1,9 @@
 Imports System.Text
 
 Imports Pelvera.SPListX.Exporting.Model
+Imports SearchRuleSettings = Pelvera.SharePoint.Remoting.UI.SearchRules
+Imports ExportRules = Pelvera.SharePoint.Remoting.UI.Rules
+Imports MetadataSubRules = Pelvera.SharePoint.Remoting.UI.SubRules
 
 Namespace SearchRuleEditor
 Partial Public Class SearchRuleForm
@@ -9,7 +12,7 @@ Partial Public Class SearchRuleForm
     Private mFilterInfo As SearchRuleSettings
 
     Private mQueryString As String
-    Private mResultType As SearchRuleSettings.SearchResultType
+    Private mResultType As Pelvera.SharePoint.Remoting.Search.SearchResultType
     Private mSearchQuery As String
     Private mErrorMessage As String = String.Empty
     Private mScopeTextPath As String
@@ -82,49 +85,49 @@ Partial Public Class SearchRuleForm
         ' Reverse of GetResultType. The strings must match the designer's ResultTypeComboBox items
         ' exactly. A type not listed here leaves the combo box without a selection.
         Select Case SearchRuleSettings.SearchResultsType
-            Case SearchRuleSettings.SearchResultType.File
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.File
                 ResultTypeComboBox.SelectedItem = "File"
-            Case SearchRuleSettings.SearchResultType.Document
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Document
                 ResultTypeComboBox.SelectedItem = "File Type"
-            Case SearchRuleSettings.SearchResultType.Solution
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Solution
                 ResultTypeComboBox.SelectedItem = "Catalog Solution"
-            Case SearchRuleSettings.SearchResultType.Web
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Web
                 ResultTypeComboBox.SelectedItem = "Site Collection"
-            Case SearchRuleSettings.SearchResultType.DocumentCenter
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.DocumentCenter
                 ResultTypeComboBox.SelectedItem = "Document Center"
-            Case SearchRuleSettings.SearchResultType.Package
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Package
                 ResultTypeComboBox.SelectedItem = "Catalog Package"
-            Case SearchRuleSettings.SearchResultType.Assembly
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Assembly
                 ResultTypeComboBox.SelectedItem = "Catalog Assembly"
-            Case SearchRuleSettings.SearchResultType.PersonalSite
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.PersonalSite
                 ResultTypeComboBox.SelectedItem = "Personal Site"
-            Case SearchRuleSettings.SearchResultType.ListItem
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.ListItem
                 ResultTypeComboBox.SelectedItem = "List Item"
-            Case SearchRuleSettings.SearchResultType.Generic
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Generic
                 ResultTypeComboBox.SelectedItem = "Catalog Generic"
-            Case SearchRuleSettings.SearchResultType.PageLayout
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.PageLayout
                 ResultTypeComboBox.SelectedItem = "Catalog Page Layout"
-            Case SearchRuleSettings.SearchResultType.SearchSite
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.SearchSite
                 ResultTypeComboBox.SelectedItem = "Search Site"
-            Case SearchRuleSettings.SearchResultType.SiteDefinition
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.SiteDefinition
                 ResultTypeComboBox.SelectedItem = "Catalog Site Definition"
-            Case SearchRuleSettings.SearchResultType.CatalogProduct
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.CatalogProduct
                 ResultTypeComboBox.SelectedItem = "Catalog Product"
-            Case SearchRuleSettings.SearchResultType.Resource
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Resource
                 ResultTypeComboBox.SelectedItem = "Catalog Resource"
-            Case SearchRuleSettings.SearchResultType.List
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.List
                 ResultTypeComboBox.SelectedItem = "List"
-            Case SearchRuleSettings.SearchResultType.All
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.All
                 ResultTypeComboBox.SelectedItem = "All Site Content"
-            Case SearchRuleSettings.SearchResultType.WorkspaceTemplate
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.WorkspaceTemplate
                 ResultTypeComboBox.SelectedItem = "Workspace Template"
-            Case SearchRuleSettings.SearchResultType.LinkResult
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.LinkResult
                 ResultTypeComboBox.SelectedItem = "Issue Item"
-            Case SearchRuleSettings.SearchResultType.PeopleResult
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.PeopleResult
                 ResultTypeComboBox.SelectedItem = "User Profile or My Site"
-            Case SearchRuleSettings.SearchResultType.UserProfile
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.UserProfile
                 ResultTypeComboBox.SelectedItem = "User Profile"
-            Case SearchRuleSettings.SearchResultType.Folder
+            Case Pelvera.SharePoint.Remoting.Search.SearchResultType.Folder
                 ResultTypeComboBox.SelectedItem = "Folder"
         End Select
     End Sub
@@ -327,7 +330,7 @@ Partial Public Class SearchRuleForm
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub AddFieldsButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddFieldsButton.Click
-        Dim ColumnSelectionForm As New ActivityExport.ColumnSelectionDialog(mSearchToolSettings, True)
+        Dim ColumnSelectionForm As New ActivityReports.ColumnPickerDialog(mSearchToolSettings, True)
         If ColumnSelectionForm.ShowDialog() = DialogResult.OK Then
             ' Repopulating clears the current property selection.
             PopulatePropertiesComboBox(mSearchToolSettings)
@@ -451,34 +454,34 @@ Partial Public Class SearchRuleForm
     End Sub
 
     'Gets the resulttype
-    Private Function GetResultType() As SearchRuleSettings.SearchResultType
+    Private Function GetResultType() As Pelvera.SharePoint.Remoting.Search.SearchResultType
 
         ' Text that matches no item, including an empty selection, falls back to Document, shown
         ' as "File Type".
-        Dim tempResultType As SearchRuleSettings.SearchResultType = SearchRuleSettings.SearchResultType.Document
+        Dim tempResultType As Pelvera.SharePoint.Remoting.Search.SearchResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Document
         Select Case ResultTypeComboBox.Text
-            Case "File Type" : tempResultType = SearchRuleSettings.SearchResultType.Document
-            Case "File" : tempResultType = SearchRuleSettings.SearchResultType.File
-            Case "Folder" : tempResultType = SearchRuleSettings.SearchResultType.Folder
-            Case "List Item" : tempResultType = SearchRuleSettings.SearchResultType.ListItem
-            Case "List" : tempResultType = SearchRuleSettings.SearchResultType.List
-            Case "Site Collection" : tempResultType = SearchRuleSettings.SearchResultType.Web
-            Case "Personal Site" : tempResultType = SearchRuleSettings.SearchResultType.PersonalSite
-            Case "Search Site" : tempResultType = SearchRuleSettings.SearchResultType.SearchSite
-            Case "Catalog Product" : tempResultType = SearchRuleSettings.SearchResultType.CatalogProduct
-            Case "Catalog Solution" : tempResultType = SearchRuleSettings.SearchResultType.Solution
-            Case "Catalog Package" : tempResultType = SearchRuleSettings.SearchResultType.Package
-            Case "Catalog Assembly" : tempResultType = SearchRuleSettings.SearchResultType.Assembly
-            Case "Catalog Resource" : tempResultType = SearchRuleSettings.SearchResultType.Resource
-            Case "Catalog Generic" : tempResultType = SearchRuleSettings.SearchResultType.Generic
-            Case "Catalog Page Layout" : tempResultType = SearchRuleSettings.SearchResultType.PageLayout
-            Case "Catalog Site Definition" : tempResultType = SearchRuleSettings.SearchResultType.SiteDefinition
-            Case "Document Center" : tempResultType = SearchRuleSettings.SearchResultType.DocumentCenter
-            Case "Workspace Template" : tempResultType = SearchRuleSettings.SearchResultType.WorkspaceTemplate
-            Case "User Profile" : tempResultType = SearchRuleSettings.SearchResultType.UserProfile
-            Case "User Profile or My Site" : tempResultType = SearchRuleSettings.SearchResultType.PeopleResult
-            Case "All Site Content" : tempResultType = SearchRuleSettings.SearchResultType.All
-            Case "Issue Item" : tempResultType = SearchRuleSettings.SearchResultType.LinkResult
+            Case "File Type" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Document
+            Case "File" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.File
+            Case "Folder" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Folder
+            Case "List Item" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.ListItem
+            Case "List" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.List
+            Case "Site Collection" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Web
+            Case "Personal Site" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.PersonalSite
+            Case "Search Site" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.SearchSite
+            Case "Catalog Product" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.CatalogProduct
+            Case "Catalog Solution" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Solution
+            Case "Catalog Package" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Package
+            Case "Catalog Assembly" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Assembly
+            Case "Catalog Resource" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Resource
+            Case "Catalog Generic" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.Generic
+            Case "Catalog Page Layout" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.PageLayout
+            Case "Catalog Site Definition" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.SiteDefinition
+            Case "Document Center" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.DocumentCenter
+            Case "Workspace Template" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.WorkspaceTemplate
+            Case "User Profile" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.UserProfile
+            Case "User Profile or My Site" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.PeopleResult
+            Case "All Site Content" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.All
+            Case "Issue Item" : tempResultType = Pelvera.SharePoint.Remoting.Search.SearchResultType.LinkResult
         End Select
 
         Return tempResultType

@@ -247,6 +247,27 @@ Namespace Pelvera.SharePoint.Remoting.Search
         OnlyFileExtension
         WorkflowInstanceId
         Rank
+        ' 015's search rule editor's result kinds (all content under its name; the others values of their own).
+        All = AllResults
+        Solution = 73
+        Web
+        DocumentCenter
+        Package
+        Assembly
+        PersonalSite
+        ListItem
+        Generic
+        PageLayout
+        SearchSite
+        SiteDefinition
+        CatalogProduct
+        Resource
+        List
+        WorkspaceTemplate
+        LinkResult
+        PeopleResult
+        UserProfile
+        Folder
     End Enum
 
 End Namespace
