@@ -42,6 +42,9 @@ Friend NotInheritable Class Constants
 
     End Class
 
+    ''' <summary>What the older batch page shows in its path boxes when nothing is exported to disk (a placeholder).</summary>
+    Friend Shared ReadOnly Property DoNotExportPath As String = NameOf(DoNotExportPath)
+
     Friend NotInheritable Class [Module]
 
         Private Sub New()
@@ -121,7 +124,7 @@ Namespace AppCore
     End Class
 
     ''' <summary>The sheets of a batch file: an Excel workbook's sheet names (read with the Open XML SDK), a text file's one.</summary>
-    Friend NotInheritable Class SheetReader
+    Partial Friend NotInheritable Class SheetReader
 
         Private Sub New()
         End Sub

@@ -1,4 +1,4 @@
-' The batch file page's (AdvancedSearchRuleWizard.BatchExportPage2) and the search rule editor's
+' The batch file pages' (AdvancedSearchRuleWizard.BatchExportPage2 and the older BatchExportPage) and the search rule editor's
 ' (SearchRuleEditor.SearchRuleForm) names that no file holds: the sign-in the batch page offers for its file
 ' (IMetadataFileView, which the page implements) and the status dialog both run their work behind (017's status
 ' dialog controller under the names they call).
@@ -23,6 +23,13 @@ Namespace usynL
         Public ReadOnly Property Key As String
         Public ReadOnly Property Argument As Object
 
+        ''' <summary>The key of the work under the older batch page's name.</summary>
+        Public ReadOnly Property StatusHeading As String
+            Get
+                Return Key
+            End Get
+        End Property
+
         ''' <summary>The key of the work (the search rule editor's name).</summary>
         Public ReadOnly Property Message As String
             Get
@@ -38,6 +45,7 @@ Namespace usynL
 
         Public Event UserAction(ByVal sender As Object, ByVal e As ProcessStatusArgs)
         Public Event StatusChanged(ByVal sender As Object, ByVal e As ProcessStatusArgs)
+        Public Event StatusUpdate(ByVal sender As Object, ByVal e As ProcessStatusArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
@@ -56,6 +64,23 @@ Namespace usynL
         End Sub
 
         ''' <summary>The status dialog, the owner of the messages shown while it runs.</summary>
+        ' The older batch page's (BatchExportPage) names.
+        Public Sub RunTaskExecution(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Public Sub SetStatusHeading(ByVal statusText As String)
+            UpdateStatus(statusText)
+        End Sub
+
+        Public Sub SetBusyStatus(ByVal busy As Boolean)
+            ProgressMarquee = busy
+        End Sub
+
+        Public Function GetStatusWindow() As IWin32Window
+            Return Dialog
+        End Function
+
         ' The search rule editor's names.
         Public Sub UpdateLog(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
             Run(owner, key, argument)
@@ -79,6 +104,7 @@ Namespace usynL
             Dim args As New ProcessStatusArgs(e.Key, e.Argument)
             RaiseEvent UserAction(sender, args)
             RaiseEvent StatusChanged(sender, args)
+            RaiseEvent StatusUpdate(sender, args)
         End Sub
 
     End Class

@@ -291,6 +291,24 @@ Public Module ItemImportFormNames
         Return items.Open(fileName, sheetName, rowCount)
     End Function
 
+    ' The older batch page's names for the task's items and their reader.
+    <Extension()> Public Function lqsFS(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function BatchRecords(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function ReadBatchPayload(ByVal items As App.ExportFilters.ItemSource, ByVal fileName As String, ByVal sheetName As String, ByRef rowCount As Long) As Boolean
+        Return items.Open(fileName, sheetName, rowCount)
+    End Function
+
+    ''' <summary>The program's name, under the name the older batch page reads it from the log provider.</summary>
+    <Extension()> Public Function ProductName(ByVal log As Diagnostics.LogProvider) As String
+        Return ApplicationInfo.ProductName
+    End Function
+
     <Extension()> Public Function SourceFieldsDataSet(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function
@@ -319,6 +337,10 @@ Public Module ItemImportFormNames
     ' --- 013 ItemSource ---
     <Extension()> Public Sub RemoveFile(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As Object, ByVal location As Object)
         items.DeleteRow(CStr(itemId), CStr(location))
+    End Sub
+
+    <Extension()> Public Sub RemoveQueryResultset(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String)
+        items.DeleteRow(itemId, location)
     End Sub
 
     <Extension()> Public Sub RemoveRowForFileSystem(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String)

@@ -72,11 +72,11 @@ Friend Class BatchExportPage
     Public Overrides Sub Load()
         Try
             AddButton.Enabled = False
-            SearchForm.Credentials = CredentialCache.DefaultCredentials
+            SearchResultsUI.SearchResultForm.Credentials = CredentialCache.DefaultCredentials
             ' The navigator's settings replace the ones given to the constructor. A navigator that
             ' is not an ExportNavigator throws here, the rest of Load is skipped and only logged,
             ' and the Finally block still runs.
-            taskSettings = CType(Navigator, ExportNavigator).TaskSettings
+            taskSettings = CType(Navigator, ActivityReports.ExportNavigator).TaskSettings
             DestinationPathTextBox.ReadOnly = Not taskSettings.FileOptions.ExportPhysicalFile
             ItemsToImportGrid.Columns("DisplayDestination").Visible = taskSettings.FileOptions.ExportPhysicalFile
 
@@ -690,7 +690,7 @@ Friend Class BatchExportPage
     End Sub
 
     Private Sub ViewExtractedMetadataButton_Click(sender As System.Object, e As System.EventArgs) Handles ViewExtractedMetadataButton.Click
-        Dim fileedit As New MetadataViewerDialog()
+        Dim fileedit As New ItemImport.PagedExportForm()
         ' The current file and sheet are written into the settings before the viewer opens. The
         ' viewer gets the records that ReadBatchPayload loaded into BatchRecords.
         taskSettings.BatchOptions.BatchFileName = FileNameTextBox.Text.Trim()
@@ -734,14 +734,14 @@ Friend Class BatchExportPage
     End Sub
 
     Private Sub ShowCSVFile_Click(sender As System.Object, e As System.EventArgs) Handles ShowCSVFile.Click
-        ShowSampleFile(BatchFileShowCase.CSV)
+        ShowSampleFile(BatchExportPage2.BatchFileShowCase.CSV)
     End Sub
 
     Private Sub ShowXLSFile_Click(sender As System.Object, e As System.EventArgs) Handles ShowXLSFile.Click
-        ShowSampleFile(BatchFileShowCase.XLS)
+        ShowSampleFile(BatchExportPage2.BatchFileShowCase.XLS)
     End Sub
 
-    Private Sub ShowSampleFile(ByVal showCase As BatchFileShowCase)
+    Private Sub ShowSampleFile(ByVal showCase As BatchExportPage2.BatchFileShowCase)
         Dim strBatchFilePath, strSourceFilePath As String
         Dim fs As FileStream = Nothing
         Dim m_SearchResource As Stream = Nothing
@@ -753,12 +753,12 @@ Friend Class BatchExportPage
             ' Copies the embedded sample into the temporary directory and opens it with its
             ' associated application. GetManifestResourceStream returns Nothing for an unknown
             ' name, so the Read below throws and the error is logged.
-            If showCase = BatchFileShowCase.XLS Then
+            If showCase = BatchExportPage2.BatchFileShowCase.XLS Then
                 strSourceFilePath = "Pelvera.SPListX.UIManagement.SampleExport.xlsx"
                 m_SearchResource = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(strSourceFilePath)
                 strBatchFilePath = AppPaths.GetAppTempDirectory() & "ExportMetadata.xlsx"
                 fs = New FileStream(strBatchFilePath, FileMode.OpenOrCreate, FileAccess.ReadWrite)
-            ElseIf showCase = BatchFileShowCase.CSV Then
+            ElseIf showCase = BatchExportPage2.BatchFileShowCase.CSV Then
                 strSourceFilePath = "Pelvera.SPListX.UIManagement.SampleExport.csv"
                 m_SearchResource = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(strSourceFilePath)
                 strBatchFilePath = AppPaths.GetAppTempDirectory() & "ExportMetadata.csv"
@@ -777,9 +777,9 @@ Friend Class BatchExportPage
                     iLen = m_SearchResource.Read(byteArray, 0, byteArray.Length)
                 Loop
             End If
-            If showCase = BatchFileShowCase.XLS Then
+            If showCase = BatchExportPage2.BatchFileShowCase.XLS Then
                 System.Diagnostics.Process.Start(AppPaths.GetAppTempDirectory() & "ExportMetadata.xlsx")
-            ElseIf showCase = BatchFileShowCase.CSV Then
+            ElseIf showCase = BatchExportPage2.BatchFileShowCase.CSV Then
                 Process.Start(AppPaths.GetAppTempDirectory() & "ExportMetadata.csv")
             End If
         Catch ex As Exception
@@ -849,10 +849,10 @@ Friend Class BatchExportPage
 
     Private Sub SelectDefinitionViewItems()
         RefreshNavigation()
-        Dim mySelectItem As EditItemsDialog
+        Dim mySelectItem As ItemImport.ItemImportForm
         Try
             taskSettings.SearchOptions.SearchBy = CoreObjects.Model.SearchOptions.SearchOptionsType.Live
-            mySelectItem = New EditItemsDialog()
+            mySelectItem = New ItemImport.ItemImportForm()
             mySelectItem.TaskSettings = taskSettings
             If mySelectItem.ShowDialog() = DialogResult.OK Then
                 ' Checks that the grid is not disposed before rebinding it after the modal dialog

@@ -29,7 +29,10 @@ namespace Pelvera.SPListX.Exporting.Model
             // The engine ListExporter's search by a site query (its batch settings decide the file names).
             SPSiteSyntax,
             // 015's search export page: the SharePoint objects added to the task's items by their addresses.
-            Url
+            Url,
+            // 015's older batch page names the batch file (0) and the live items (1) so.
+            Batch = BatchFile,
+            Live = BrowseMode
 
         }
 
