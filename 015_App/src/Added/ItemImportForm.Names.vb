@@ -8,7 +8,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.SharePoint.Remoting.UI
 Imports Pelvera.SPListX.Exporting.Model
 
-Public Module ItemImportFormNames
+Friend Module ItemImportFormNames
 
     ' --- 032 SPTreeNode ---
     <Extension()> Public Function NodeType(ByVal node As SPTreeNode) As SPTreeNodeType
