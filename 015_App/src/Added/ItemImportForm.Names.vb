@@ -309,6 +309,10 @@ Friend Module ItemImportFormNames
         Return ApplicationInfo.ProductName
     End Function
 
+    <Extension()> Public Function InitializeMetadataReader(ByVal items As App.ExportFilters.ItemSource, ByVal fileName As String, ByVal sheetName As String, ByRef rowCount As Long) As Boolean
+        Return items.Open(fileName, sheetName, rowCount)
+    End Function
+
     <Extension()> Public Function SourceFieldsDataSet(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function
@@ -660,6 +664,8 @@ Namespace usynL
     Partial Public Class StatusUpdater
 
         Public Event StatusUpdateCanceled(ByVal sender As Object, ByVal e As ProgressEventArgs)
+        ''' <summary>The same work event under the batch source page's name.</summary>
+        Public Event InvokeProcess(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
         Public Sub SetTitle(ByVal statusText As String)
             UpdateStatus(statusText)
@@ -682,7 +688,9 @@ Namespace usynL
         End Function
 
         Private Sub OnAddOrRemove(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
-            RaiseEvent StatusUpdateCanceled(sender, New ProgressEventArgs(e.Key, e.Argument))
+            Dim args As New ProgressEventArgs(e.Key, e.Argument)
+            RaiseEvent StatusUpdateCanceled(sender, args)
+            RaiseEvent InvokeProcess(sender, args)
         End Sub
 
     End Class

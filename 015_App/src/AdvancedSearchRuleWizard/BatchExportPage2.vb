@@ -18,6 +18,8 @@ Partial Public Class BatchExportPage2
     Public Enum BatchFileShowCase
         CSV
         XLS
+        ' The batch source page (App.Export.Forms.BatchSourcePage) names the workbook sample so.
+        XLSX = XLS
     End Enum
 
     Private taskSettings As TaskSettings

@@ -12,7 +12,7 @@ Public Class BatchSourcePage
 
     Inherits usynL.WizardPageBase
 
-    Implements usynL.ICredentialsProvider
+    Implements usynL.IMetadataFileView
 
 
     ''' <summary>
@@ -33,23 +33,23 @@ Public Class BatchSourcePage
     <DefaultValue(GetType(StsProvider), "NativeRpc")> _
     Dim sourceProvider As StsProvider = StsProvider.NativeRpc
     Dim isBrowsing As Boolean = False
-    Protected Overrides ReadOnly Property SupportsCancel() As Boolean
+    Public Overrides ReadOnly Property SupportsCancel() As Boolean
         Get
             Return True
         End Get
     End Property
-    Protected Overrides ReadOnly Property SupportsFinish() As Boolean
+    Public Overrides ReadOnly Property SupportsFinish() As Boolean
         Get
             ' Finish is offered only on the last page of the wizard.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Protected Overrides ReadOnly Property SupportsBack() As Boolean
+    Public Overrides ReadOnly Property SupportsBack() As Boolean
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
-    Protected Overrides ReadOnly Property SupportsNext() As Boolean
+    Public Overrides ReadOnly Property SupportsNext() As Boolean
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
@@ -58,7 +58,7 @@ Public Class BatchSourcePage
     ''' Going back never triggers Validate, so the user can leave with an incomplete file or
     ''' profile.
     ''' </summary>
-    Protected Overrides ReadOnly Property ValidateOnBack() As Boolean
+    Public Overrides ReadOnly Property ValidateOnBack() As Boolean
         Get
             Return False
         End Get
@@ -189,7 +189,7 @@ Public Class BatchSourcePage
     End Sub
 
     Private Sub cmdViewExtractedMetadata_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdViewExtractedMetadata.Click
-        Dim frmView As New SearchResultsUI.PreviewDialog()
+        Dim frmView As New ItemImport.PagedExportForm()
         ' These values are written into the settings before GetPagewiseReader is taken, so the
         ' preview uses the current file and sheet even if Save has not run.
         objTaskSettings.BatchOptions.BatchFileName = txtFileName.Text.ToLower
@@ -226,7 +226,7 @@ Public Class BatchSourcePage
     Dim ipDomainUserName As String
 
     <[ReadOnly](True)> _
-    Public ReadOnly Property UserName() As String Implements usynL.ICredentialsProvider.UserName
+    Public ReadOnly Property UserName() As String Implements usynL.IMetadataFileView.UserName
         Get
             Return ipDomainUserName
         End Get
@@ -234,7 +234,7 @@ Public Class BatchSourcePage
 
     Dim ipDomainName As String
     <[ReadOnly](True)> _
-    Public ReadOnly Property DomainName() As String Implements usynL.ICredentialsProvider.DomainName
+    Public ReadOnly Property DomainName() As String Implements usynL.IMetadataFileView.DomainName
         Get
             Return ipDomainName
         End Get
@@ -242,7 +242,7 @@ Public Class BatchSourcePage
 
     Dim ipPassword As String
     <[ReadOnly](True)> _
-    Public ReadOnly Property Password() As Integer Implements usynL.ICredentialsProvider.Password
+    Public ReadOnly Property Password() As Integer Implements usynL.IMetadataFileView.Password
         Get
             Return ipPassword
         End Get
@@ -457,9 +457,9 @@ Public Class BatchSourcePage
         Me.cboSheetName.Items.Clear()
         Try
             If txtFileName.Text.EndsWith(My.Resources.XLSXExtension, StringComparison.InvariantCultureIgnoreCase) Then
-                Me.cboSheetName.Items.AddRange(AppEnvironment.WorkbookSheets.GetSheetNames(txtFileName.Text).ToArray())
+                Me.cboSheetName.Items.AddRange(AppCore.SheetReader.GetSheetNames(txtFileName.Text).ToArray())
             Else
-                Me.cboSheetName.Items.AddRange(SettingsStorage.CSVReader.GetSheetNames(txtFileName.Text).ToArray)
+                Me.cboSheetName.Items.AddRange(AppCore.SheetReader.GetSheetNames(txtFileName.Text).ToArray)
             End If
 
         Catch ex As Exception
@@ -543,12 +543,12 @@ Public Class BatchSourcePage
 
 #End Region
     Private Sub ShowCSVFile_Click(sender As Object, e As EventArgs) Handles ShowCSVFile.Click
-        OpenyourfilenowWizard_Click(BatchFileShowCase.CSV)
+        OpenyourfilenowWizard_Click(AdvancedSearchRuleWizard.BatchExportPage2.BatchFileShowCase.CSV)
     End Sub
     Private Sub ShowXLSXFile_Click(sender As Object, e As EventArgs) Handles ShowXLSXFile.Click
-        OpenyourfilenowWizard_Click(BatchFileShowCase.XLSX)
+        OpenyourfilenowWizard_Click(AdvancedSearchRuleWizard.BatchExportPage2.BatchFileShowCase.XLSX)
     End Sub
-    Private Sub OpenyourfilenowWizard_Click(SampleFile As BatchFileShowCase)
+    Private Sub OpenyourfilenowWizard_Click(SampleFile As AdvancedSearchRuleWizard.BatchExportPage2.BatchFileShowCase)
         Dim csvTemplateFile As FileStream = Nothing
         Dim csvReadFile As Stream = Nothing
         Dim csvIW As BinaryWriter = Nothing
@@ -556,12 +556,12 @@ Public Class BatchSourcePage
             If Not Directory.Exists(AppEnvironment.AppPaths.SamplesDirectory) Then
                 Directory.CreateDirectory(AppEnvironment.AppPaths.SamplesDirectory)
             End If
-            If SampleFile = BatchFileShowCase.XLSX Then
+            If SampleFile = AdvancedSearchRuleWizard.BatchExportPage2.BatchFileShowCase.XLSX Then
                 csvReadFile = Assembly.GetExecutingAssembly().GetManifestResourceStream(My.Resources.csvBatchSampleXlsxFile)
                 ' FileMode.Create overwrites any earlier copy, so the sample always matches the
                 ' embedded resource.
                 csvTemplateFile = New FileStream(AppEnvironment.AppPaths.SamplesDirectory & My.Resources.csvBatchSampleXlsxFileName, FileMode.Create, FileAccess.ReadWrite)
-            ElseIf SampleFile = BatchFileShowCase.CSV Then
+            ElseIf SampleFile = AdvancedSearchRuleWizard.BatchExportPage2.BatchFileShowCase.CSV Then
                 csvReadFile = Assembly.GetExecutingAssembly().GetManifestResourceStream(My.Resources.CSVBatchFile)
                 csvTemplateFile = New FileStream(AppEnvironment.AppPaths.SamplesDirectory & My.Resources.CSVBatchFileName, FileMode.Create, FileAccess.ReadWrite)
             End If
@@ -600,11 +600,11 @@ Public Class BatchSourcePage
         End Try
         ' The sample is opened with its associated application only if the copy exists, which a
         ' failed copy may prevent.
-        If SampleFile = BatchFileShowCase.XLSX Then
+        If SampleFile = AdvancedSearchRuleWizard.BatchExportPage2.BatchFileShowCase.XLSX Then
             If (IO.File.Exists(AppEnvironment.AppPaths.SamplesDirectory & My.Resources.csvBatchSampleXlsxFileName)) Then
                 System.Diagnostics.Process.Start(AppEnvironment.AppPaths.SamplesDirectory & My.Resources.csvBatchSampleXlsxFileName)
             End If
-        ElseIf SampleFile = BatchFileShowCase.CSV Then
+        ElseIf SampleFile = AdvancedSearchRuleWizard.BatchExportPage2.BatchFileShowCase.CSV Then
             If (IO.File.Exists(AppEnvironment.AppPaths.SamplesDirectory & My.Resources.CSVBatchFileName)) Then
                 System.Diagnostics.Process.Start(AppEnvironment.AppPaths.SamplesDirectory & My.Resources.CSVBatchFileName)
             End If
