@@ -4,6 +4,9 @@ Imports System.Security.Permissions
 Imports Pelvera.Windows.Management
 Imports System.Web.Services.Protocols
 Imports Pelvera.SharePoint.Remoting.RequestManagement
+Imports ProfileStore = AppEnvironment.CredentialHelper
+Imports AccountHelper = AppEnvironment.CredentialHelper
+Imports AppServices = Logging.LogProvider
 
 Namespace MetadataExportPages
 ''' <summary>
@@ -300,7 +303,7 @@ Public Class SingleSignOnCredentialsPage
     End Sub
 
     Private Sub ProfileManagerButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProfileManagerButton.Click
-        Dim profileManager As New SharePointSearch.ProfileManagerForm
+        Dim profileManager As New ItemImport.ProfileManagerForm
         profileManager.ShowDialog(Me)
         ' Read after the dialog closes and before LoadProfileList, since clearing the items can
         ' reset the text.
