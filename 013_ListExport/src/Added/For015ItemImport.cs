@@ -1,5 +1,6 @@
 // The source site's members that 015's items editor (ItemImport.ItemImportForm) reads and writes back with the
-// task and the model does not hold: the user name of a SAML sign-in and the favorite the site was chosen from.
+// task and the model does not hold: the user name of a SAML sign-in and the favorite the site was chosen from; and the
+// browser sign-in flag the source site page sets.
 namespace Pelvera.SPListX.Exporting.Model
 {
     public partial class SiteDetails
@@ -9,5 +10,8 @@ namespace Pelvera.SPListX.Exporting.Model
 
         /// <summary>The favorite the source site was chosen from.</summary>
         public string FavoriteName = "";
+
+        /// <summary>Whether the online site was found signed in through the browser (015's source site page sets it).</summary>
+        public bool msOnPortelLoad;
     }
 }

@@ -3,6 +3,11 @@ Imports Pelvera.SPListX.Exporting.Model
 
 Imports Io = System.IO
 Imports System.ServiceModel
+Imports ProfileStore = AppEnvironment.CredentialHelper
+Imports AccountHelper = AppEnvironment.CredentialHelper
+Imports AppServices = Logging.LogProvider
+Imports SharePointException = SiteManagement.SharePointException
+Imports ISharePointStatusService = SiteAccess.IRemoteService
 
 Namespace MetadataExportPages
 ''' <summary>
@@ -97,7 +102,7 @@ Public Class SourceSitePage
 
     Public Overrides Sub Load()
         Try
-            currentTaskSettings = CType(Navigator, IWizardNavigator).TaskSettings
+            currentTaskSettings = CType(Navigator, ActivityReports.ExportNavigator).TaskSettings
             provider = currentTaskSettings.SourceSite.Provider
             isMSOnline = False
 
@@ -312,7 +317,7 @@ Public Class SourceSitePage
                 saveFavorites()
             End If
 
-            CType(Navigator, IWizardNavigator).Web = siteWeb
+            CType(Navigator, ActivityReports.ExportNavigator).Web = siteWeb
         Catch ex As Exception
             AppServices.GetLogger().WriteToLog(ResourceStrings.ValidateUrlLogSource(), ResourceStrings.SaveAuthenticationLogMessage(), ex.Message)
         Finally
@@ -450,7 +455,7 @@ Public Class SourceSitePage
         updateAuthBasicFormView()
 
         Dim selectedProfile As String
-        Dim m As SharePointSearch.ProfileManagerForm = New SharePointSearch.ProfileManagerForm()
+        Dim m As ItemImport.ProfileManagerForm = New ItemImport.ProfileManagerForm()
         m.ShowDialog(Me)
 
         selectedProfile = ProfileList.Text
