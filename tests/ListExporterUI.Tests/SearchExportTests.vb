@@ -28,4 +28,29 @@ Public Class SearchExportTests
         Assert.False(search.AndFilter)
     End Sub
 
+    <Fact>
+    Public Sub APropertyConditionAddedOnThePageIsSavedWithTheSearch()
+        Dim task As New TaskSettings()
+        Using host As New Form()
+            Dim page As New App.Export.Forms.SearchRulePage("SearchRules", task)
+            page.Dock = DockStyle.Fill
+            host.Controls.Add(page)
+            host.Show()
+            page.Load()
+            ' The user picks a property (a committed choice enables Add and offers its operators),
+            ' an operator and a value, then adds the condition.
+            page.PropertiesComboBox.SelectedIndex = 0
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(page.PropertiesComboBox, New Object() {EventArgs.Empty})
+            page.OperatorComboBox.SelectedIndex = 0
+            page.ValueText.Text = "Reports"
+            page.AddPropertyButton.PerformClick()
+            page.Save()
+        End Using
+
+        Dim search As Pelvera.SharePoint.Remoting.UI.SearchRules = task.SearchRuleSettings
+        Assert.Equal(1, search.Rules.Count)
+        Assert.Equal(1, search.PropertyCollection.Count)
+        Assert.Equal("Reports", search.PropertyCollection(0).value)
+    End Sub
+
 End Class
