@@ -313,6 +313,19 @@ Friend Module ItemImportFormNames
         Return items.Open(fileName, sheetName, rowCount)
     End Function
 
+    ' The task details window's names for the task's readers (its items sheet; the search's items) and name.
+    <Extension()> Public Function PagewiseReader(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function viewgroupby(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.SearchItems
+    End Function
+
+    <Extension()> Public Function SettingsTaskName(ByVal task As TaskSettings) As String
+        Return task.TaskName
+    End Function
+
     <Extension()> Public Function SourceFieldsDataSet(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function
@@ -456,6 +469,16 @@ Namespace ConfigHelpers
         ''' <summary>The folder of the favorites file (as the favorites form keeps it).</summary>
         Public Shared Function GetFolderPath() As String
             Return GetLocalStoragePath()
+        End Function
+
+        ''' <summary>The program's folder (the task report's pages are read from there).</summary>
+        Public Shared Function InstallationDirectory() As String
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Function
+
+        ''' <summary>The folder of the saved tasks (013 TaskBase.TasksRoot: each task in a folder of its name).</summary>
+        Public Shared Function SettingsDirectory() As String
+            Return Pelvera.SPListX.TaskBase.TasksRoot
         End Function
 
         Public Shared ReadOnly Property DataFolder As String
@@ -833,6 +856,27 @@ Namespace usynL
 
         Private Sub OnWorkFinished(ByVal sender As Object, ByVal e As FinishedEventArgs) Handles Me.Finished
             If IsCancelRequested Then RaiseEvent UserCancelled(sender, New LoadRequestEventArgs(e.Key))
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace ItemImport
+
+    ''' <summary>A text file shown read-only (the task details window's execution log); an empty or missing path shows nothing.</summary>
+    Public Class PreviewDialog
+        Inherits Form
+
+        Public Sub New(ByVal filePath As String)
+            Text = ApplicationInfo.Title
+            Size = New Drawing.Size(640, 420)
+            StartPosition = FormStartPosition.CenterParent
+            Dim content As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both, .Dock = DockStyle.Fill, .WordWrap = False}
+            If Not String.IsNullOrEmpty(filePath) AndAlso IO.File.Exists(filePath) Then
+                content.Text = IO.File.ReadAllText(filePath)
+            End If
+            Controls.Add(content)
         End Sub
 
     End Class

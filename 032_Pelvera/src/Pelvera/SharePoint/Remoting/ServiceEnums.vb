@@ -311,6 +311,8 @@ Namespace Pelvera.SharePoint.Remoting.UI
         AllContentInIndex
         ' 015's items editor names the whole index the tenant's.
         Tenant = AllContentInIndex
+        ' 015's task report: the site's content source (a scope of its own).
+        SiteContentSource = 2
     End Enum
 
     Public Enum SearchEnumerationLevel
@@ -318,6 +320,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
         ItemsOnly
         ' 015's items editor: the child sites are enumerated (All), or none of the structure (the current folder's items).
         AllChildSites = All
+        AllResults = All
         None = ItemsOnly
         CurrentFolder = ItemsOnly
     End Enum

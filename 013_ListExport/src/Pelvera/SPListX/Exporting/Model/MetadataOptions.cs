@@ -167,6 +167,9 @@ namespace Pelvera.SPListX.Exporting.Model
             ColumnBased = Column,
 
             ViewBased = View,
+            // 015's task report: the list's columns, a list view's columns.
+            List = Column,
+            ListView = View,
 
             Metadata = Column
 
@@ -219,6 +222,11 @@ namespace Pelvera.SPListX.Exporting.Model
             SelectedColumns = ExportSelected,
 
             DefaultColumnsExceptPermission = 4,
+            // 015's task report: writable columns only, the selected columns of the default or the browser view
+            // (kinds of their own).
+            IncludeWritableColumnsOnly = 5,
+            SelectedColumnsInDefaultView = 6,
+            SelectedColumnsInBrowserView = 7,
             // 015's wizard page resets the columns to this default (the field's initial value).
             ListFormsOnly = ExportAllUserDefined,
             // 015's column renaming: the renamed columns are picked from the selected ones.
@@ -257,6 +265,9 @@ namespace Pelvera.SPListX.Exporting.Model
             Mdb = MDB,
 
             Excel = XLSX,
+            // 015's task report names the workbook kinds so.
+            Excel2007 = XLSX,
+            ExcelPre2007 = XLS,
 
             Xml = XML,
 

@@ -32,7 +32,10 @@ namespace Pelvera.SPListX.Exporting.Model
             Url,
             // 015's older batch page names the batch file (0) and the live items (1) so.
             Batch = BatchFile,
-            Live = BrowseMode
+            Live = BrowseMode,
+            // 015's task details and report: the search by a site query, and the preview (a kind of its own).
+            SearchByQuery = SPSiteSyntax,
+            Preview = 6
 
         }
 

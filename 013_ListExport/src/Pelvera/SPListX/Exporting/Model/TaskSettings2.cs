@@ -212,6 +212,9 @@ namespace Pelvera.SPListX.Exporting.Model
             RangeBasedOnMajorVersion = SpecificVersions,
             RangeOfDate = SpecificDateVersions,
             RangeBasedOnModifiedDate = SpecificDateVersions,
+            // 015's task report (App/ImportOptions/ExportReport): a date range, and no versions (a kind of its own).
+            Date = SpecificDateVersions,
+            None = 9,
             RangeBasedOnMinorVersion = MajorVersions,
             CurrentVersionOnly = LatestVersion,
             OnlyLatestVersion = LatestVersion,
@@ -349,6 +352,11 @@ namespace Pelvera.SPListX.Exporting.Model
             /// Represents the ExportSelectedViews.
             /// </summary>
             ExportSelectedViews,
+            // 015's task report names the view column choices so (kinds of their own).
+            AllViewColumns = 4,
+            AllViewColumnsCustomColumns = 5,
+            CustomColumns = 6,
+            SelectedView = 7,
             // The same members under the names the export pages use.
             NoViewOption = DoNotExportView,
             DefaultView = ExportDefaultView,
