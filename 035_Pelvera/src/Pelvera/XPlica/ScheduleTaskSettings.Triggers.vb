@@ -1,13 +1,11 @@
 Imports System.Xml.Serialization
 
-' The schedule's triggers and actions that 039's task settings pages read and write (the task scheduler's vocabulary of
-' another version). This schedule has one trigger: the first trigger of the list is the schedule itself, so what a page
-' sets on it goes into the settings that SaveScheduleSettings hands to the scheduler, and what the advanced and month
-' options dialogs set on the settings reads back through it. The action (the task runner and its arguments) is
-' kept as it is given.
+' The schedule's triggers and actions that 039's task settings pages read and write (017's PelveraTaskScheduler types,
+' the task scheduler's vocabulary of another version; see 017_Pelvera/src/PelveraTaskScheduler/ScheduleTrigger.vb).
 Namespace Pelvera.XPlica
 
     Partial Public Class ScheduleTaskSettings
+        Implements PelveraTaskScheduler.IScheduleTriggerOwner
 
         ''' <summary>The separator of the schedule's lists (months, week days), as the settings join them.</summary>
         Public Const LIST_DELIMITER As String = " | "
@@ -30,220 +28,117 @@ Namespace Pelvera.XPlica
         <XmlIgnore()>
         Public Property Actions() As List(Of PelveraTaskScheduler.ScheduleTaskAction)
 
-    End Class
-
-End Namespace
-
-Namespace PelveraTaskScheduler
-
-    ''' <summary>When a trigger starts the task; the values are those of the schedule's run types.</summary>
-    Public Enum ScheduleTaskRunType
-        IDailyRunSchedule = 0
-        IWeeklyRunSchedule = 1
-        IMonthlyRunSchedule = 2
-        IMonthlyDOWRunSchedule = 3
-        IOnceScheduleTask = 4
-        IAtStartupScheduleTask = 5
-        IAtLogonScheduleTask = 6
-        IOnIdleScheduleTask = 7
-        Once = IOnceScheduleTask
-    End Enum
-
-    ''' <summary>What a scheduled task starts: the task runner and its arguments.</summary>
-    Public Class ScheduleTaskAction
-        Public Property ScheduleTaskRunnerAbsolutePath() As String
-        Public Property ScheduleTaskRunnerArguments() As String
-    End Class
-
-    ''' <summary>
-    ''' A trigger of a scheduled task. Until it is attached to a schedule it keeps its own values; once attached (as the
-    ''' first trigger of ScheduleTaskSettings.Triggers) it reads and writes that schedule's settings.
-    ''' </summary>
-    Public Class ScheduleTrigger
-
-        Private _owner As Pelvera.XPlica.ScheduleTaskSettings
-        Private _runType As ScheduleTaskRunType
-        Private _daysInterval As Integer = 1
-        Private _weeksInterval As Integer = 1
-        Private _daysOfMonth As Integer = 1
-        Private _selectedWeekDays As String = String.Empty
-        Private _selectedWeekParts As String = String.Empty
-        Private _selectedMonths As String = String.Empty
-        Private _startDateTime As Date = Date.Now
-        Private _endDateTime As Date = Date.Today
-        Private _hasEndDate As Boolean
-        Private _isRepeated As Boolean
-        Private _repeatCount As Integer
-        Private _repeatDuration As Integer
-
-        Public Property EnableSchedule() As Boolean
-
-        ''' <summary>Binds the trigger to the schedule and hands it the values set so far.</summary>
-        Friend Sub Attach(ByVal owner As Pelvera.XPlica.ScheduleTaskSettings)
-            If owner Is _owner Then Return
-            _owner = Nothing
-            Dim values() As Object = {ScheduleRunType, DaysInterval, WeeksInterval, DaysOfMonth, SelectedWeekDays, SelectedWeekParts, SelectedMonths, StartDateTime, EndDateTime, HasEndDate, IsRepeated, RepeatCount, RepeatDuration}
-            _owner = owner
-            ScheduleRunType = CType(values(0), ScheduleTaskRunType)
-            DaysInterval = CInt(values(1))
-            WeeksInterval = CInt(values(2))
-            DaysOfMonth = CInt(values(3))
-            SelectedWeekDays = CStr(values(4))
-            SelectedWeekParts = CStr(values(5))
-            SelectedMonths = CStr(values(6))
-            StartDateTime = CDate(values(7))
-            EndDateTime = CDate(values(8))
-            HasEndDate = CBool(values(9))
-            IsRepeated = CBool(values(10))
-            RepeatCount = CInt(values(11))
-            RepeatDuration = CInt(values(12))
-        End Sub
-
-        Public Property ScheduleRunType() As ScheduleTaskRunType
+        ' The settings as the first trigger of Triggers reads and writes them.
+        Private Property TriggerRunType() As Integer Implements PelveraTaskScheduler.IScheduleTriggerOwner.RunType
             Get
-                If _owner IsNot Nothing Then Return CType(CInt(_owner.ScheduleRunType), ScheduleTaskRunType)
-                Return _runType
-            End Get
-            Set(ByVal value As ScheduleTaskRunType)
-                _runType = value
-                If _owner IsNot Nothing Then _owner.ScheduleRunType = CType(CInt(value), Pelvera.XPlica.ScheduleTaskRunType)
-            End Set
-        End Property
-
-        Public Property DaysInterval() As Integer
-            Get
-                If _owner IsNot Nothing Then Return _owner.DaysInterval
-                Return _daysInterval
+                Return CInt(ScheduleRunType)
             End Get
             Set(ByVal value As Integer)
-                _daysInterval = value
-                If _owner IsNot Nothing Then _owner.DaysInterval = value
+                ScheduleRunType = CType(value, ScheduleTaskRunType)
             End Set
         End Property
-
-        Public Property WeeksInterval() As Integer
+        Private Property TriggerDaysInterval() As Integer Implements PelveraTaskScheduler.IScheduleTriggerOwner.DaysInterval
             Get
-                If _owner IsNot Nothing Then Return _owner.WeeksInterval
-                Return _weeksInterval
+                Return DaysInterval
             End Get
             Set(ByVal value As Integer)
-                _weeksInterval = value
-                If _owner IsNot Nothing Then _owner.WeeksInterval = value
+                DaysInterval = value
             End Set
         End Property
-
-        Public Property DaysOfMonth() As Integer
+        Private Property TriggerWeeksInterval() As Integer Implements PelveraTaskScheduler.IScheduleTriggerOwner.WeeksInterval
             Get
-                If _owner IsNot Nothing Then Return _owner.DayOfMonth
-                Return _daysOfMonth
+                Return WeeksInterval
             End Get
             Set(ByVal value As Integer)
-                _daysOfMonth = value
-                If _owner IsNot Nothing Then _owner.DayOfMonth = value
+                WeeksInterval = value
             End Set
         End Property
-
-        Public Property SelectedWeekDays() As String
+        Private Property TriggerDayOfMonth() As Integer Implements PelveraTaskScheduler.IScheduleTriggerOwner.DayOfMonth
             Get
-                If _owner IsNot Nothing Then Return _owner.SelectedWeekDays
-                Return _selectedWeekDays
+                Return DayOfMonth
+            End Get
+            Set(ByVal value As Integer)
+                DayOfMonth = value
+            End Set
+        End Property
+        Private Property TriggerSelectedWeekDays() As String Implements PelveraTaskScheduler.IScheduleTriggerOwner.SelectedWeekDays
+            Get
+                Return SelectedWeekDays
             End Get
             Set(ByVal value As String)
-                _selectedWeekDays = value
-                If _owner IsNot Nothing Then _owner.SelectedWeekDays = value
+                SelectedWeekDays = value
             End Set
         End Property
-
-        ''' <summary>The week of the month (monthly by week day); a name of the schedule's week parts sets its week part.</summary>
-        Public Property SelectedWeekParts() As String
+        Private Property TriggerWeekPart() As Integer Implements PelveraTaskScheduler.IScheduleTriggerOwner.WeekPart
             Get
-                Return _selectedWeekParts
+                Return CInt(WeekPart)
+            End Get
+            Set(ByVal value As Integer)
+                WeekPart = CType(value, ScheduleTaskWeekPart)
+            End Set
+        End Property
+        Private Property TriggerSelectedMonths() As String Implements PelveraTaskScheduler.IScheduleTriggerOwner.SelectedMonths
+            Get
+                Return SelectedMonths
             End Get
             Set(ByVal value As String)
-                _selectedWeekParts = value
-                Dim weekPart As Pelvera.Windows.Application.Schedule.ScheduleTaskWeekPart
-                If _owner IsNot Nothing AndAlso [Enum].TryParse(value, True, weekPart) Then _owner.WeekPart = weekPart
+                SelectedMonths = value
             End Set
         End Property
-
-        Public Property SelectedMonths() As String
+        Private Property TriggerStartDate() As String Implements PelveraTaskScheduler.IScheduleTriggerOwner.StartDate
             Get
-                If _owner IsNot Nothing Then Return _owner.SelectedMonths
-                Return _selectedMonths
+                Return StartDate
             End Get
             Set(ByVal value As String)
-                _selectedMonths = value
-                If _owner IsNot Nothing Then _owner.SelectedMonths = value
+                StartDate = value
             End Set
         End Property
-
-        ''' <summary>The first start; the schedule keeps it as its start date and start time.</summary>
-        Public Property StartDateTime() As Date
+        Private Property TriggerStartTime() As String Implements PelveraTaskScheduler.IScheduleTriggerOwner.StartTime
             Get
-                If _owner IsNot Nothing AndAlso IsDate(_owner.StartTime) Then Return CDate(_owner.StartTime)
-                Return _startDateTime
+                Return StartTime
             End Get
-            Set(ByVal value As Date)
-                _startDateTime = value
-                If _owner IsNot Nothing Then
-                    _owner.StartDate = CStr(value.Date)
-                    _owner.StartTime = CStr(value)
-                End If
+            Set(ByVal value As String)
+                StartTime = value
             End Set
         End Property
-
-        Public Property EndDateTime() As Date
+        Private Property TriggerEndDate() As String Implements PelveraTaskScheduler.IScheduleTriggerOwner.EndDate
             Get
-                If _owner IsNot Nothing AndAlso IsDate(_owner.EndDate) Then Return CDate(_owner.EndDate)
-                Return _endDateTime
+                Return EndDate
             End Get
-            Set(ByVal value As Date)
-                _endDateTime = value
-                If _owner IsNot Nothing Then _owner.EndDate = CStr(value)
+            Set(ByVal value As String)
+                EndDate = value
             End Set
         End Property
-
-        Public Property HasEndDate() As Boolean
+        Private Property TriggerHasEndDate() As Boolean Implements PelveraTaskScheduler.IScheduleTriggerOwner.HasEndDate
             Get
-                If _owner IsNot Nothing Then Return _owner.HasEndDate
-                Return _hasEndDate
+                Return HasEndDate
             End Get
             Set(ByVal value As Boolean)
-                _hasEndDate = value
-                If _owner IsNot Nothing Then _owner.HasEndDate = value
+                HasEndDate = value
             End Set
         End Property
-
-        Public Property IsRepeated() As Boolean
+        Private Property TriggerIsRepeated() As Boolean Implements PelveraTaskScheduler.IScheduleTriggerOwner.IsRepeated
             Get
-                If _owner IsNot Nothing Then Return _owner.IsRepeated
-                Return _isRepeated
+                Return IsRepeated
             End Get
             Set(ByVal value As Boolean)
-                _isRepeated = value
-                If _owner IsNot Nothing Then _owner.IsRepeated = value
+                IsRepeated = value
             End Set
         End Property
-
-        Public Property RepeatCount() As Integer
+        Private Property TriggerRepeatedCount() As Integer Implements PelveraTaskScheduler.IScheduleTriggerOwner.RepeatedCount
             Get
-                If _owner IsNot Nothing Then Return _owner.RepeatedCount
-                Return _repeatCount
+                Return RepeatedCount
             End Get
             Set(ByVal value As Integer)
-                _repeatCount = value
-                If _owner IsNot Nothing Then _owner.RepeatedCount = value
+                RepeatedCount = value
             End Set
         End Property
-
-        Public Property RepeatDuration() As Integer
+        Private Property TriggerRepeatedDuration() As Integer Implements PelveraTaskScheduler.IScheduleTriggerOwner.RepeatedDuration
             Get
-                If _owner IsNot Nothing Then Return _owner.RepeatedDuration
-                Return _repeatDuration
+                Return RepeatedDuration
             End Get
             Set(ByVal value As Integer)
-                _repeatDuration = value
-                If _owner IsNot Nothing Then _owner.RepeatedDuration = value
+                RepeatedDuration = value
             End Set
         End Property
 
