@@ -190,5 +190,8 @@ namespace Pelvera.DocKIT.Controls
         Overwrite = 10,
         Preserve = 11
     }
-    public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value }
+    // LeftBracket..Operator: the names 027's function builder reads the lexer's tokens by (a letter is Text, any other
+    // mark Operator).
+    public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value,
+        LeftBracket = Open_Bracket, RightBracket = Close_Bracket, Text = Function, Operator = Value }
 }
