@@ -67,36 +67,3 @@ Namespace Pelvera.XPlica.UIManagement
 
 End Namespace
 
-Namespace Pelvera.XPlica.UIManagement.Dialogs
-
-    Partial Class CategoriesList
-        Private Const [STR_Black] As String = NameOf([STR_Black])
-        Private Const [STR_Blue] As String = NameOf([STR_Blue])
-        Private Const [STR_CBDrawItemErr] As String = NameOf([STR_CBDrawItemErr])
-        Private Const [STR_CBSelectedIndexErr] As String = NameOf([STR_CBSelectedIndexErr])
-        Private Const [STR_CMDOKErr] As String = NameOf([STR_CMDOKErr])
-        Private Const [STR_CategoriesListCaption] As String = NameOf([STR_CategoriesListCaption])
-        Private Const [STR_Category] As String = NameOf([STR_Category])
-        Private Const [STR_ColorName] As String = NameOf([STR_ColorName])
-        Private Const [STR_Cyan] As String = NameOf([STR_Cyan])
-        Private Const [STR_DeserialCategoryErr] As String = NameOf([STR_DeserialCategoryErr])
-        Private Const [STR_EmptyColorName] As String = NameOf([STR_EmptyColorName])
-        Private Const [STR_Fuchsia] As String = NameOf([STR_Fuchsia])
-        Private Const [STR_Gray] As String = NameOf([STR_Gray])
-        Private Const [STR_Green] As String = NameOf([STR_Green])
-        Private Const [STR_Maroon] As String = NameOf([STR_Maroon])
-        Private Const [STR_MoreColors] As String = NameOf([STR_MoreColors])
-        Private Const [STR_Name] As String = NameOf([STR_Name])
-        Private Const [STR_Navy] As String = NameOf([STR_Navy])
-        Private Const [STR_Olive] As String = NameOf([STR_Olive])
-        Private Const [STR_Orange] As String = NameOf([STR_Orange])
-        Private Const [STR_Purple] As String = NameOf([STR_Purple])
-        Private Const [STR_Red] As String = NameOf([STR_Red])
-        Private Const [STR_SerialCategoryErr] As String = NameOf([STR_SerialCategoryErr])
-        Private Const [STR_Teal] As String = NameOf([STR_Teal])
-        Private Const [STR_White] As String = NameOf([STR_White])
-        Private Const [STR_Yellow] As String = NameOf([STR_Yellow])
-    End Class
-
-End Namespace
-

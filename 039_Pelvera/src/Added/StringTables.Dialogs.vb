@@ -483,17 +483,6 @@ Namespace Pelvera.XPlica.UIManagement.Dialogs
         Public Const [sComProcessing] As String = NameOf([sComProcessing])
     End Class
 
-    ''' <summary>The resource texts of the category dialogs, read by key: each text is its key (placeholder).</summary>
-    Friend NotInheritable Class ResourceMgr
-        Public Shared Function LoadString(ByVal name As String) As String
-            Return name
-        End Function
-    End Class
-
-    Friend NotInheritable Class MetaDataBorderColorProperties
-        Public Const [AllItemColorProperty] As String = NameOf([AllItemColorProperty])
-    End Class
-
 End Namespace
 
 Namespace Pelvera.XPlica.UIManagement

@@ -978,7 +978,7 @@ Public Class TaskSettingsView
     End Sub
 
     Private Sub btnCatogory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCatogory.Click
-        Dim category As New Pelvera.Dockit.UIManagement.Dialogs.CategoriesList(False)
+        Dim category As New Pelvera.XPlica.UIManagement.Dialogs.CategoriesList(False)
         If category.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
             DeserializeActiveGroups()
             SetCategoryColor(category.SelectedCategory.Name)
