@@ -3,7 +3,7 @@
 Namespace ItemImport
 
     Public Class AddProfileDialog
-        Inherits Pelvera.Dockit.AllList.UIManagement.Dialogs.ProfileDialog
+        Inherits Pelvera.XPlica.UIManagement.Dialogs.ProfileDialog
 
     End Class
 

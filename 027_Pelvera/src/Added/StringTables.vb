@@ -47,55 +47,6 @@ Namespace My.Resources
 End Namespace
 
 Namespace My.Resources
-    ''' <summary>String resources of the credential-profile dialog (ProfileDialog), not in the resource file.</summary>
-    Friend Module ProfileDialogResources
-        Friend ReadOnly Property InvalidUser() As String
-            Get
-                Return NameOf(InvalidUser)
-            End Get
-        End Property
-        Friend ReadOnly Property ProfileScheduleText() As String
-            Get
-                Return NameOf(ProfileScheduleText)
-            End Get
-        End Property
-        Friend ReadOnly Property ProfileAlreadyExists1() As String
-            Get
-                Return NameOf(ProfileAlreadyExists1)
-            End Get
-        End Property
-        Friend ReadOnly Property ProfileAlreadyExists2() As String
-            Get
-                Return NameOf(ProfileAlreadyExists2)
-            End Get
-        End Property
-        Friend ReadOnly Property ProfileDialog() As String
-            Get
-                Return NameOf(ProfileDialog)
-            End Get
-        End Property
-        Friend ReadOnly Property AddProfileFunction() As String
-            Get
-                Return NameOf(AddProfileFunction)
-            End Get
-        End Property
-        Friend ReadOnly Property UserNameErrorMessage() As String
-            Get
-                Return NameOf(UserNameErrorMessage)
-            End Get
-        End Property
-        Friend ReadOnly Property EnterPasswordInfo() As String
-            Get
-                Return NameOf(EnterPasswordInfo)
-            End Get
-        End Property
-        Friend ReadOnly Property PasswordMatch() As String
-            Get
-                Return NameOf(PasswordMatch)
-            End Get
-        End Property
-    End Module
-
     ''' <summary>String resources of the save-template dialog (SaveTemplateDialog), not in the resource file.</summary>
     Friend Module TemplateDialogResources
         Friend ReadOnly Property TEMPLATENAME_VALIDATIONERROR() As String
