@@ -132,3 +132,22 @@ namespace DocumentTools
         }
     }
 }
+
+// The formula editor under the names 027's FunctionBuilder calls it by (its designer names the control RTBTextControl).
+namespace ActivityViews
+{
+    public partial class FormulaEditor
+    {
+        /// <summary>PositionCaret: after a bare "=", else inside the last opening bracket.</summary>
+        public void SetCursorPosition()
+        {
+            PositionCaret();
+        }
+
+        /// <summary>InsertFunction: "Name()" at the caret, the caret between the brackets.</summary>
+        public void SetFunctionValue(string functionText)
+        {
+            InsertFunction(functionText);
+        }
+    }
+}

@@ -190,5 +190,7 @@ namespace Pelvera.DocKIT.Controls
         Overwrite = 10,
         Preserve = 11
     }
-    public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value }
+    public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value,
+        // The names 027's FunctionBuilder checks a formula by (one per-character token each, as FormulaLexer gives them).
+        LeftBracket = Open_Bracket, RightBracket = Close_Bracket, Text = Function, Operator = Syntax }
 }

@@ -58,7 +58,7 @@ Public Class FunctionBuilder
             ' The checks run in order and only on OK. The three checks here always run;
             ' CheckBracket runs only if they found nothing, and IsMatchFormula only if
             ' CheckBracket found nothing too. Each later step assumes the earlier ones passed.
-            If Me.DialogResult = Windows.Forms.DialogResult.OK Then
+            If Me.DialogResult = System.Windows.Forms.DialogResult.OK Then
 
                 Me.CheckValideFormula()
 
