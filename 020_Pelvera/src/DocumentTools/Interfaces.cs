@@ -33,7 +33,11 @@ namespace Pelvera.DocKIT
     {
         PreviousPage,
         NextPage,
-        FinishWizard
+        FinishWizard,
+        // The names 027's TaskWizardForm navigates by.
+        Back = PreviousPage,
+        Next = NextPage,
+        Finish = FinishWizard
     }
     /// <summary>
     /// Outcome of a run or a settings check; several values describe why a run stopped early.
