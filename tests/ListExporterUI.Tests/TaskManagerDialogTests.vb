@@ -19,7 +19,7 @@ Public Class TaskManagerDialogTests
     ''' <summary>
     ''' Clicks the item and, while the modal dialog it opens runs, hands that dialog to the action.
     ''' </summary>
-    Private Shared Sub ClickAndAnswer(Of T As Form)(ByVal item As ToolStripItem, ByVal answer As Action(Of T))
+    Friend Shared Sub ClickAndAnswer(Of T As Form)(ByVal item As ToolStripItem, ByVal answer As Action(Of T))
         Dim answered As Boolean = False
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick, Sub()

@@ -120,9 +120,6 @@ Namespace Forms
     Public Class OptionsForm
         Inherits ProductDialog
     End Class
-    Public Class EditForm
-        Inherits ProductDialog
-    End Class
     Public Class ReportDialog
         Inherits ProductDialog
     End Class

@@ -33,10 +33,6 @@ Namespace TaskTree
     End Class
 
 
-    Public Class TaskEditDialog
-        Inherits ProductDialog
-    End Class
-
     ''' <summary>Shows the service log names of a task.</summary>
     Public Class ServiceLogNames
         Inherits ProductDialog

@@ -390,9 +390,11 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ShowEditDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewTaskToolStripMenuItem.Click, EditTaskToolStripMenuItem.Click, MainToolStripButton_CopyTask.Click, exportButton.Click
-        Dim frmEdit As New EditForm
+        Dim isNew As Boolean = sender Is NewTaskToolStripMenuItem OrElse sender Is MainToolStripButton_CopyTask
+        If Not isNew Then LoadSelectedTask()
+        Dim frmEdit = TaskWizardCommand.Create(If(isNew, String.Empty, TaskName), If(isNew, String.Empty, TaskType))
         ' The list reloads only on OK, so Cancel leaves the grid as it was.
-        If frmEdit.ShowDialog(Me) = DialogResult.OK Then
+        If frmEdit.ShowWizard() = DialogResult.OK Then
             LoadTaskList()
         End If
     End Sub

@@ -388,8 +388,10 @@ Namespace TaskTree
         End Sub
 
         Private Sub ShowTaskEditDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles NewTaskMenuItem.Click, EditTaskMenuItem.Click, NewTaskButton.Click, EditTaskButton.Click
-            Dim construct = New TaskEditDialog
-            Dim result = construct.ShowDialog(Me)
+            Dim isNew As Boolean = sender Is NewTaskMenuItem OrElse sender Is NewTaskButton
+            If Not isNew Then LoadSelectedTask()
+            Dim construct = TaskWizardCommand.Create(If(isNew, String.Empty, TaskName), If(isNew, String.Empty, TaskType))
+            Dim result = construct.ShowWizard()
             If result = System.Windows.Forms.DialogResult.OK Then
                 ReloadTaskTree()
             End If

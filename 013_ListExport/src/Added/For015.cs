@@ -26,10 +26,15 @@ namespace Pelvera.SPListX.Exporting.Model
             return Load(taskName, taskName);
         }
 
-        /// <summary>The task wizard's settings: the saved task of the name, or new settings of the type for an empty name (Load).</summary>
+        /// <summary>
+        /// The task wizard's settings: the saved task of the name, or new settings of the type for an empty name (Load).
+        /// A new task keeps the type as its export mode, which the task windows hand the wizard again to edit it.
+        /// </summary>
         public static TaskSettings CreateTaskSettings(string taskName, string taskType)
         {
-            return Load(taskName, taskType);
+            TaskSettings settings = Load(taskName, taskType);
+            if (settings != null && string.IsNullOrEmpty(settings.GetExportMode())) settings.SetExportMode(taskType);
+            return settings;
         }
 
         /// <summary>Makes these settings the settings of a new task of the name, in that task's own folder.</summary>
@@ -56,5 +61,17 @@ namespace Pelvera.SPListX.Exporting.Model
     {
         /// <summary>Whether the online site is reached through the browser's active sign-in (015's site page sets it).</summary>
         public bool UseIEWebAuth { get; set; }
+    }
+}
+
+namespace Pelvera.SPListX.Exporting.Model
+{
+    public partial class TaskSettings
+    {
+        /// <summary>The list the task exports (015's file options page fills its list-name macro with it).</summary>
+        public string SharePointListName() { return ListName; }
+
+        /// <summary>The kind of workbook the metadata file is written as (its metadata file format).</summary>
+        public string WorkbookType() { return Metadata.MetadataFileFormat.ToString(); }
     }
 }

@@ -74,6 +74,16 @@ Namespace AppEnvironment
             Return Global.ExportHostModel.PathValidator.IsValid(folderName)
         End Function
 
+        ''' <summary>Whether a file name holds no character that a file name can't hold.</summary>
+        Public Shared Function ValidFileName(ByVal fileName As String) As Boolean
+            Return Global.ExportHostModel.PathValidator.IsValid(fileName)
+        End Function
+
+        ''' <summary>The format of the current-date macro's sample.</summary>
+        Public Shared Function CurrentDateFormatMacro() As String
+            Return DateTimeFormat()
+        End Function
+
         Public Shared Function GetDateFormat() As String
             Return DateTimeFormat()
         End Function

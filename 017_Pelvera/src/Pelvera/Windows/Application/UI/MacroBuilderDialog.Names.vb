@@ -64,5 +64,46 @@ Partial Public NotInheritable Class MacroBuilderDialog
         Return Result
     End Function
 
+    ' The file options page's names (015 App.Export.Forms.FileOptionsPage).
+
+    ''' <summary>The result is a file name built from macros (IsFile).</summary>
+    Public Property MacroOnly() As Boolean
+        Get
+            Return IsFile
+        End Get
+        Set(ByVal value As Boolean)
+            IsFile = value
+        End Set
+    End Property
+
+    ''' <summary>The delimiters each inserted field is enclosed in: the brace style of that pair.</summary>
+    Public Sub SetFieldLabel(ByVal openingDelimiter As String, ByVal closingDelimiter As String)
+        Select Case openingDelimiter & closingDelimiter
+            Case "{}" : MacroBraceStyle = MacroFieldParenthesis.FlowerBraces
+            Case "[]" : MacroBraceStyle = MacroFieldParenthesis.SquareBrackets
+            Case "<>" : MacroBraceStyle = MacroFieldParenthesis.AngleParenthesis
+        End Select
+    End Sub
+
+    Public Property AllowedFields() As MacroFieldParenthesis
+        Get
+            Return MacroBraceStyle
+        End Get
+        Set(ByVal value As MacroFieldParenthesis)
+            MacroBraceStyle = value
+        End Set
+    End Property
+
+    ''' <summary>Characters the result may not hold: typing one of them is refused.</summary>
+    Public Property IllegalCharacters() As String = String.Empty
+
+    Private Sub RefuseIllegalCharacter(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ResultTextBox.KeyPress
+        If Not String.IsNullOrEmpty(IllegalCharacters) AndAlso IllegalCharacters.IndexOf(e.KeyChar) >= 0 Then e.Handled = True
+    End Sub
+
+    Public Function CurrentText() As String
+        Return Result
+    End Function
+
 End Class
 End Namespace

@@ -13,6 +13,8 @@ Namespace Pelvera.Windows.Application.UI
         Exclamation
         ' 015's folder page: no style of its own, the field delimiters it gives stand (MacroBuilderDialog.AddHyphenBeforeMacroValue).
         None
+        ' 015's file options page names the curly style Curly.
+        Curly = FlowerBraces
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
