@@ -84,6 +84,15 @@ Namespace AppEnvironment
             Return DateTimeFormat()
         End Function
 
+        Public Shared Function IsValidPathName(ByVal pathName As String) As Boolean
+            Return Global.ExportHostModel.PathValidator.IsValid(pathName)
+        End Function
+
+        ''' <summary>The format of the time-stamp macro's sample.</summary>
+        Public Shared Function GetTimestampFormat() As String
+            Return DateTimeFormat()
+        End Function
+
         Public Shared Function GetDateFormat() As String
             Return DateTimeFormat()
         End Function

@@ -39,6 +39,11 @@ Partial Public Class WizardPageBase
         ShowErrorMessage(targetControl, message, caption, buttons, icon)
     End Sub
 
+    ''' <summary>The version options page's name for ShowWarning.</summary>
+    Protected Sub ShowInvalidControl(ByVal targetControl As Control, ByVal message As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon)
+        ShowErrorMessage(targetControl, message, caption, buttons, icon)
+    End Sub
+
     ''' <summary>Clears the page's error icons (FormView.ClearError), as each edit of the page's fields does.</summary>
     Protected Sub ShowImportSettingsPage()
         ClearError()

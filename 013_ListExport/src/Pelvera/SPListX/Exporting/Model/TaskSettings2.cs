@@ -221,7 +221,12 @@ namespace Pelvera.SPListX.Exporting.Model
             Range = SpecificVersions,
             CustomFolderName = 6,
             Custom = 7,
-            Manual = 8
+            Manual = 8,
+            // 015's version options page (App/Export/Forms/VersionOptionsPage).
+            AllVersion = AllVersions,
+            VersionRange = SpecificVersions,
+            VersionDateRange = SpecificDateVersions,
+            MajorVersion = MajorVersions
         }
     }
 

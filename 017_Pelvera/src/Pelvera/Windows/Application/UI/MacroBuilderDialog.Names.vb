@@ -105,5 +105,32 @@ Partial Public NotInheritable Class MacroBuilderDialog
         Return Result
     End Function
 
+    ' The version options page's names (015 App.Export.Forms.VersionOptionsPage).
+
+    Public Sub SetParenthesis(ByVal parenthesis As MacroFieldParenthesis)
+        MacroBraceStyle = parenthesis
+    End Sub
+
+    ''' <summary>Whether the given macros can be picked and inserted (the macro list).</summary>
+    Public Sub EnableInternalMacros(ByVal enable As Boolean)
+        MacrotionaryView.Enabled = enable
+    End Sub
+
+    ''' <summary>An example of the result under its caption, shown in the dialog's note.</summary>
+    Public Sub SetExampleText(ByVal exampleText As String, ByVal caption As String)
+        Note = caption & " " & exampleText
+    End Sub
+
+    ''' <summary>The help topic of the dialog (nothing reads it).</summary>
+    Public Property HelpLink As String
+
+    Public Sub SetHelpLink(ByVal link As String)
+        HelpLink = link
+    End Sub
+
+    Public Function GetMacroText() As String
+        Return Result
+    End Function
+
 End Class
 End Namespace

@@ -15,6 +15,8 @@ Namespace Pelvera.Windows.Application.UI
         None
         ' 015's file options page names the curly style Curly.
         Curly = FlowerBraces
+        ' and its version options page CurlyBraces.
+        CurlyBraces = FlowerBraces
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
