@@ -413,6 +413,11 @@ Namespace App.Export.Ui
         Public Shared ReadOnly Property [bzq] As String = NameOf([bzq])
         Public Shared ReadOnly Property [bzr] As String = NameOf([bzr])
         Public Shared ReadOnly Property [erq] As String = NameOf([erq])
+        Public Shared ReadOnly Property [µ] As String = NameOf([µ])
+        Public Shared ReadOnly Property [Ο] As String = NameOf([Ο])
+        Public Shared ReadOnly Property [Σ] As String = NameOf([Σ])
+        Public Shared ReadOnly Property [Ѕ] As String = NameOf([Ѕ])
+        Public Shared ReadOnly Property [ґ] As String = NameOf([ґ])
     End Class
 
 End Namespace

@@ -73,7 +73,7 @@ Friend Class SiteCredentialsPage
             ' The alias lists must be filled before SelectComboBoxItem runs, because
             ' FindStringExact only searches Items.
             GetStoredCredentialAliases()
-            If taskSettings.SourceSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.StoredCredential Then
+            If taskSettings.SourceSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.UseStoredProfile Then
                 SourceStoredCredentialRadioButton.Checked = True
                 '' select the entry in combo box if it is same entry stored, otherwise keep it as it is
                 If ControlHost.CredentialStore.CredentialExists(taskSettings.SourceSite.UserContextName) Then
@@ -96,11 +96,11 @@ Friend Class SiteCredentialsPage
             End If
 
             Select Case taskSettings.DestinationSite.UserContextType
-                Case Pelvera.XPlica.Exporting.Model.SiteCredentialType.EffectiveAccount
+                Case Pelvera.XPlica.Exporting.Model.SiteCredentialType.UseCurrentContext
                     DestinationEffectiveAccountRadioButton.Checked = True
                 ' SameAsSource shows the source name as a stored credential. Save only writes
                 ' EffectiveAccount or StoredCredential, so this becomes StoredCredential on save.
-                Case Pelvera.XPlica.Exporting.Model.SiteCredentialType.SameAsSource
+                Case Pelvera.XPlica.Exporting.Model.SiteCredentialType.UseInherited
                     DestinationStoredCredentialRadioButton.Checked = True
                     DestinationUserComboBox.Text = taskSettings.SourceSite.UserContextName
                     DestinationPasswordTextBox.Focus()
@@ -144,10 +144,10 @@ Friend Class SiteCredentialsPage
             Dim password As String = SourcePasswordTextBox.Text
 
             If SourceEffectiveAccountRadioButton.Checked Then
-                taskSettings.SourceSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.EffectiveAccount
+                taskSettings.SourceSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.UseCurrentContext
                 taskSettings.SourceSite.UserContextName = String.Empty
             ElseIf SourceStoredCredentialRadioButton.Checked Then
-                taskSettings.SourceSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.StoredCredential
+                taskSettings.SourceSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.UseStoredProfile
                 taskSettings.SourceSite.UserContextName = SourceUserComboBox.Text.Trim()
                 If ControlHost.CredentialStore.CredentialExists(username) Then
 
@@ -167,10 +167,10 @@ Friend Class SiteCredentialsPage
             username = DestinationUserComboBox.Text.Trim()
             password = DestinationPasswordTextBox.Text
             If DestinationEffectiveAccountRadioButton.Checked Then
-                taskSettings.DestinationSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.EffectiveAccount
+                taskSettings.DestinationSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.UseCurrentContext
                 taskSettings.DestinationSite.UserContextName = String.Empty
             ElseIf DestinationStoredCredentialRadioButton.Checked Then
-                taskSettings.DestinationSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.StoredCredential
+                taskSettings.DestinationSite.UserContextType = Pelvera.XPlica.Exporting.Model.SiteCredentialType.UseStoredProfile
                 taskSettings.DestinationSite.UserContextName = DestinationUserComboBox.Text.Trim()
                 If ControlHost.CredentialStore.CredentialExists(username) Then
                     If String.Compare(ResourceStrings.bfu(), password, StringComparison.InvariantCultureIgnoreCase) <> 0 Then
