@@ -31,4 +31,24 @@ Public Class ExportWizardTests
         End Using
     End Sub
 
+    ' Job 6: the collect requests' credential prompt stores the profile the user enters (part 016's profile store).
+    <Fact>
+    Public Sub CredentialPromptOkStoresTheEnteredProfile()
+        Dim profile As String = "t39-prompt-" & Guid.NewGuid().ToString("N")
+        Try
+            Using dialog As New CollectRequests.CredentialDialog()
+                dialog.ShowCredentialPrompt("Migrator", "1.0", "http://127.0.0.1/sites/a", String.Empty)
+                dialog.Show()
+                Find(Of ComboBox)(dialog, "ProfileList").Text = profile
+                Find(Of TextBox)(dialog, "PasswordTextBox").Text = "secret"
+                Find(Of Button)(dialog, "OKButton").PerformClick()
+                Assert.Equal(DialogResult.OK, dialog.DialogResult)
+                Assert.Equal(profile, dialog.UserName)
+            End Using
+            Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
 End Class
