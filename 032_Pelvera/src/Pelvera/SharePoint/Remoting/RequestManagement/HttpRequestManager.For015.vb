@@ -27,6 +27,16 @@ Partial Public Class HttpRequestManager
         End Get
     End Property
 
+    ''' <summary>
+    ''' The task wizard's call on close (015 TaskWizard/TaskWizardForm.vb, under 015's name for this class,
+    ''' ITreeViewEventHandler): asks a window that shows the task tree to read it again (it handles RefreshRequested).
+    ''' </summary>
+    Public Shared Event RefreshRequested As EventHandler
+
+    Public Shared Sub RefreshTreeView()
+        RaiseEvent RefreshRequested(Nothing, EventArgs.Empty)
+    End Sub
+
 End Class
 
 End Namespace
