@@ -13,6 +13,17 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
             return CreateInstance(taskName, taskType);
         }
 
+        /// <summary>The task copier's names: a saved task opened by name and type, and saved again under a new name.</summary>
+        public static TaskSettings Open(string taskName, string taskType)
+        {
+            return CreateInstance(taskName, taskType);
+        }
+
+        public void ChangeTaskName(string taskName)
+        {
+            SetBaseDate(taskName);
+        }
+
         public string GetTargetListUrl()
         {
             return DestinationSite.TargetLibraryUrl;
