@@ -46,7 +46,7 @@ Namespace ActivityLogExport
                         ' Convert.ToDateTime parses with the current culture. A value it cannot
                         ' parse throws before Save, so nothing is written for the new task.
                         destinationTaskSettings.ScheduleSettings.StartTime = Convert.ToDateTime(destinationTaskSettings.ScheduleSettings.StartTime).ToString(AppResources.ResourceStrings.StartTimeFormat())
-                        destinationTaskSettings.Save()
+                        destinationTaskSettings.Save(True)
                     End If
 
                     If (IO.Directory.Exists(sourcePath)) Then
