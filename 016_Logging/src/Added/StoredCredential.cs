@@ -12,7 +12,9 @@ namespace Pelvera.Windows.Management
         /// <summary>015's name for <see cref="Generic"/>.</summary>
         GenericCredential = Generic,
         /// <summary>039's name for a user name and password.</summary>
-        UsernamePassword
+        UsernamePassword,
+        /// <summary>022's run-as dialog's name for the run-as account (027's twin, RunAsDialog, asks for Enterprise).</summary>
+        Credential = Enterprise
     }
 
     /// <summary>Stored logon credentials, kept by their name in the profiles' store.</summary>

@@ -24,6 +24,14 @@ Namespace CredentialHelpers
             Return ProfileManagerBase.AddProfile(profileName, password)
         End Function
 
+        ''' <summary>
+        ''' The run-as account that the run-as dialog checks before it closes: kept in the profile store, False when
+        ''' it can't be (027's twin of the dialog, RunAsDialog, stores the account at that place).
+        ''' </summary>
+        Public Shared Function ValidateCredential(ByVal userName As String, ByVal password As String) As Boolean
+            Return AddUserCredential(userName, password)
+        End Function
+
         ''' <summary>Replaces the stored password of the profile.</summary>
         Public Shared Function UpdateUsernamePassword(ByVal profileName As String, ByVal password As String) As Boolean
             ProfileManagerBase.RemoveProfile(profileName)
