@@ -1,7 +1,7 @@
 ' The site sign-in dialog that Startup opens before an interactive run (missing from the first
 ' commit), written from its calls: SiteLoginForm confirms the sign-in of a site whose provider signs in
 ' through its own login page. The account dialog, CredentialsForm, is part 022's
-' CredentialDialogs.CredentialsForm (built in part 039's project).
+' CredentialDialogs.CredentialsForm.
 Imports System.Net
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 

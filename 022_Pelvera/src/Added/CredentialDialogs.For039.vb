@@ -1,9 +1,9 @@
 ' What the run-as credentials dialog (CredentialDialogs/CredentialsForm) calls and no file of the first commit
-' declares. It compiles with the dialog in part 039's project (the From022 group there), because the profile
-' manager that the dialog opens is 039's.
+' declares (first written for part 039's project, where the dialog was compiled while the profile manager it opens
+' stood there; that manager is now in 027's project).
 '  - CredentialTexts: the dialog's string-table members; each returns its own name as a placeholder.
-'  - ProfileManagerDialog: the name under which the dialog opens the credential profile manager, 039's
-'    Pelvera.XPlica.UIManagement.Dialogs.ProfileManagerDialog.
+'  - ProfileManagerDialog: the name under which the dialog opens the credential profile manager,
+'    Pelvera.XPlica.UIManagement.Dialogs.ProfileManagerDialog (039's, built in 027's project).
 '  - The members with which the runner (002's Startup) asks the dialog for an account: New(storeCredentials),
 '    LoginUI_Mode/Authentication, SetImpersonationName, GetUserLogIn and GetComputedCredential, the dialog's
 '    own StoreCurrentUserCredentials, UserName and Credentials under the names the runner calls.

@@ -1,7 +1,7 @@
 ' What the credential prompts of App.CredentialPrompts (LoginDialog, CredentialPromptControl) call and no file of
-' the first commit declares. They compile with these in part 039's project (the From022 group there), because the
-' profile dialog they open is 039's.
-'  - CredentialDialog: the stored-profile dialog the prompts open from their profile button, 039's
+' the first commit declares (first written for part 039's project, where the prompts were compiled while the profile
+' dialog they open stood there; it is now in 027's project).
+'  - CredentialDialog: the stored-profile dialog the prompts open from their profile button,
 '    Pelvera.XPlica.UIManagement.Dialogs.ProfileManagerDialog (its UserName is the profile chosen).
 '  - CredentialPromptTexts: the prompts' string-table members; each returns its own name as a placeholder.
 Namespace App.CredentialPrompts
