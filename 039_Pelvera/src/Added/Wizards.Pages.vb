@@ -147,13 +147,13 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
             Return MyBase.Validate()
         End Function
 
-        ''' <summary>Keeps both sites and their accounts and hands the navigator the two webs.</summary>
+        ''' <summary>Keeps both sites and their accounts and hands the navigator the two webs it connected to (SPWeb).</summary>
         Public Overrides Sub Save()
             _source.SaveTo(_taskSettings.SourceSite, True)
             _destination.SaveTo(_taskSettings.DestinationSite, True)
             With CType(Navigator, Navigators.DefaultTaskNavigator)
-                .SourceWeb = New WebManagement.WebClient(_taskSettings.SourceSite.URL, _source.CreateRequestManager(_taskSettings.SourceSite, FindForm()))
-                .DestinationWeb = New WebManagement.WebClient(_taskSettings.DestinationSite.URL, _destination.CreateRequestManager(_taskSettings.DestinationSite, FindForm()))
+                .SourceWeb = _source.CreateRequestManager(_taskSettings.SourceSite, FindForm()).Connect(_taskSettings.SourceSite.URL)
+                .DestinationWeb = _destination.CreateRequestManager(_taskSettings.DestinationSite, FindForm()).Connect(_taskSettings.DestinationSite.URL)
             End With
             MyBase.Save()
         End Sub
@@ -246,8 +246,8 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
         Public Overrides Sub Save()
             _source.SaveTo(_taskSettings.SourceSite, False)
             _destination.SaveTo(_taskSettings.DestinationSite, False)
-            Dim sourceWeb As New WebManagement.WebClient(_taskSettings.SourceSite.URL, _source.CreateRequestManager(_taskSettings.SourceSite, FindForm()))
-            Dim destinationWeb As New WebManagement.WebClient(_taskSettings.DestinationSite.URL, _destination.CreateRequestManager(_taskSettings.DestinationSite, FindForm()))
+            Dim sourceWeb As New ServiceAccessor(_taskSettings.SourceSite.URL, _source.CreateRequestManager(_taskSettings.SourceSite, FindForm()))
+            Dim destinationWeb As New ServiceAccessor(_taskSettings.DestinationSite.URL, _destination.CreateRequestManager(_taskSettings.DestinationSite, FindForm()))
             If TypeOf Navigator Is Navigators.BulkTaskNavigator Then
                 CType(Navigator, Navigators.BulkTaskNavigator).SourceWeb = sourceWeb
                 CType(Navigator, Navigators.BulkTaskNavigator).DestinationWeb = destinationWeb
@@ -299,12 +299,12 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
 
 End Namespace
 
-Namespace Pelvera.SharePoint.Remoting.WebManagement
+Namespace Pelvera.SharePoint.Remoting
 
-    ''' <summary>A web the wizard's pages reached: its address and the request manager (with its credentials) that
-    ''' reaches it (the name under which part 022's task wizard manager holds its web).</summary>
-    Public Class WebClient
-        Implements Pelvera.SharePoint.Remoting.ISharePointSite
+    ''' <summary>A site of a batch or bulk task as the wizard's pages reach it: its address (empty where the batch file
+    ''' names the sites) and the request manager (with its credentials) that reaches it.</summary>
+    Public Class ServiceAccessor
+        Implements Pelvera.SharePoint.Remoting.IServiceAccessor
 
         Private ReadOnly _url As String
         Private ReadOnly _requestManager As Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager
