@@ -51,4 +51,21 @@ Public Class ExportWizardTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SharePointViewsPageSavesTheSelectedViewsOneALine()
+        Dim settings As New TaskSettings()
+        Using page As New ExportWizard.SharePointViewsPage("SharePointViews", settings)
+            page.Load()
+            Find(Of RadioButton)(page, "RadioValueSelected_1292").Checked = True
+            Dim views As TextBox = Find(Of TextBox)(page, "TxtSelectedView_9128")
+            ' The box shows its prompt until the first change clears it (as focusing it does).
+            views.Text = String.Empty
+            views.Text = "All Items" & vbCrLf & "Open Tasks"
+            page.Save()
+        End Using
+
+        Assert.Equal(ExportSharePointViewsOptions.ExportSelected, settings.Metadata.ExportSharePointViews)
+        Assert.Equal(New String() {"All Items", "Open Tasks"}, settings.Metadata.Views.ToArray())
+    End Sub
+
 End Class

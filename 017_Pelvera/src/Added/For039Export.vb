@@ -1,3 +1,5 @@
+Imports System.Windows.Forms
+
 Namespace WizardFramework
 
 ''' <summary>
@@ -36,6 +38,45 @@ Partial Public Class WizardPageBase
 
     Protected Sub RemoveCredentialWithoutPrompt()
         ClearError()
+    End Sub
+
+End Class
+
+End Namespace
+
+Namespace usynL
+
+''' <summary>
+''' The page helpers under the names that part 039's ExportWizard pages call on usynL.WizardPageBase: the banner title
+''' (HeaderTitle), the page's help text (WhatsThisText), an error shown beside a control with its caption, and the
+''' navigator told that the page's state changed (RaiseItemChanged).
+''' </summary>
+Partial Public Class WizardPageBase
+
+    Public Property HeaderTitle() As String
+        Get
+            Return Title
+        End Get
+        Set(ByVal value As String)
+            Title = value
+        End Set
+    End Property
+
+    Public Property WhatsThisText() As String
+        Get
+            Return HelpString
+        End Get
+        Set(ByVal value As String)
+            HelpString = value
+        End Set
+    End Property
+
+    Protected Sub ShowError(ByVal targetControl As Control, ByVal caption As String, ByVal message As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon)
+        ShowErr(targetControl, caption, message, buttons, icon)
+    End Sub
+
+    Protected Sub RaiseItemChanged()
+        NotifyStateChanged()
     End Sub
 
 End Class

@@ -72,14 +72,14 @@ Friend Class SharePointViewsPage
     ''' </summary>
     Public Overrides Sub Load()
         Try
-            ' AllViewsRadio stands for ExportSharePointViewsOptions.None and NoViewsRadio for All,
+            ' AllViewsRadio stands for ExportSharePointViewsOptions.DoNotExport and NoViewsRadio for All,
             ' in both Load and Save.
             Select Case metadata.ExportSharePointViews
-                Case ExportSharePointViewsOptions.None
+                Case ExportSharePointViewsOptions.DoNotExport
                     AllViewsRadio.Checked = True
-                Case ExportSharePointViewsOptions.All
+                Case ExportSharePointViewsOptions.ExportAll
                     NoViewsRadio.Checked = True
-                Case ExportSharePointViewsOptions.Selected
+                Case ExportSharePointViewsOptions.ExportSelected
                     ' This must be checked before the text is set: its CheckedChanged enables the
                     ' box, so the TextChanged from the next line clears Tag and the loaded views
                     ' are no longer treated as the prompt.
@@ -100,9 +100,9 @@ Friend Class SharePointViewsPage
             End Select
             ' Unknown values leave the radio buttons as the designer set them.
             Select Case metadata.viewOption
-                Case MetadataSettings.ExistingViewSettingsOptions.Default
+                Case MetadataSettings.ExistingViewSettingsOptions.DontOverwrite
                     KeepExistingRadio.Checked = True
-                Case MetadataSettings.ExistingViewSettingsOptions.Copy
+                Case MetadataSettings.ExistingViewSettingsOptions.Overwrite
                     ReplaceExistingRadio.Checked = True
             End Select
         Catch ex As Exception
@@ -142,15 +142,15 @@ Friend Class SharePointViewsPage
         Try
 
             If AllViewsRadio.Checked Then
-                taskSettings.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.None
+                taskSettings.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.DoNotExport
                 taskSettings.Metadata.Views.Clear()
 
             ElseIf NoViewsRadio.Checked Then
-                taskSettings.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.All
+                taskSettings.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.ExportAll
                 taskSettings.Metadata.Views.Clear()
 
             ElseIf SelectViewsRadio.Checked Then
-                taskSettings.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.Selected
+                taskSettings.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.ExportSelected
                 taskSettings.Metadata.Views.Clear()
                 ' Lines end in CR LF, so splitting on CR leaves a leading LF that Trim removes.
                 ' Example: "A" CR LF "B" gives "A" and "B". Blank lines are stored as empty
@@ -162,15 +162,15 @@ Friend Class SharePointViewsPage
                 Next
 
             Else
-                taskSettings.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.None
+                taskSettings.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.DoNotExport
                 taskSettings.Metadata.Views.Clear()
             End If
 
             'Option for views that already exist.
             If ReplaceExistingRadio.Enabled Then
                 If KeepExistingRadio.Checked Then
-                    taskSettings.Metadata.viewOption = MetadataSettings.ExistingViewSettingsOptions.Default
-                Else : taskSettings.Metadata.viewOption = MetadataSettings.ExistingViewSettingsOptions.Copy
+                    taskSettings.Metadata.viewOption = MetadataSettings.ExistingViewSettingsOptions.DontOverwrite
+                Else : taskSettings.Metadata.viewOption = MetadataSettings.ExistingViewSettingsOptions.Overwrite
                 End If
             End If
 
