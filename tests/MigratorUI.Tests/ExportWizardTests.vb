@@ -68,4 +68,17 @@ Public Class ExportWizardTests
         Assert.Equal(New String() {"All Items", "Open Tasks"}, settings.Metadata.Views.ToArray())
     End Sub
 
+    <Fact>
+    Public Sub BulkExportVersionPageSavesTheLastMajorVersionThroughThePageInterface()
+        Dim settings As New TaskSettings()
+        Using page As New ExportWizard.BulkExportVersionPage("BulkExportVersion", settings)
+            Dim wizardPage As Wizard.IWizardPage = page
+            wizardPage.Load()
+            Find(Of RadioButton)(page, ExportWizard.Strings2.GetThirdVersionRadioName()).Checked = True
+            wizardPage.Save()
+        End Using
+
+        Assert.Equal(BulkExportVersionOption.BulkExportVersion.LastMajor, settings.BulkExportVersion.option)
+    End Sub
+
 End Class

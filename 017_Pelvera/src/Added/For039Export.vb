@@ -82,3 +82,81 @@ Partial Public Class WizardPageBase
 End Class
 
 End Namespace
+
+Namespace Wizard
+
+''' <summary>
+''' The page's Load and Save through the page interface, as part 039's bulk export version page implements them.
+''' </summary>
+Partial Public Interface IWizardPage
+    Sub Load()
+    Sub Save()
+End Interface
+
+''' <summary>
+''' The base implements the page interface with its own members, so that a page implements only the members it
+''' changes (015's schedule page: UpdateDisplay and ValidateView; 039's bulk export version page: Load and Save):
+''' by default UpdateDisplay shows the page's values again (Load) and ValidateView checks them (Validate).
+''' </summary>
+Partial Public Class WizardPageBase
+    Implements IWizardPage
+
+    Private ReadOnly Property IWizardPage_SupportsNext() As Boolean Implements IWizardPage.SupportsNext
+        Get
+            Return SupportsNext
+        End Get
+    End Property
+
+    Private ReadOnly Property IWizardPage_SupportsBack() As Boolean Implements IWizardPage.SupportsBack
+        Get
+            Return SupportsBack
+        End Get
+    End Property
+
+    Private ReadOnly Property IWizardPage_SupportsFinish() As Boolean Implements IWizardPage.SupportsFinish
+        Get
+            Return SupportsFinish
+        End Get
+    End Property
+
+    Private ReadOnly Property IWizardPage_SupportsCancel() As Boolean Implements IWizardPage.SupportsCancel
+        Get
+            Return SupportsCancel
+        End Get
+    End Property
+
+    Private ReadOnly Property IWizardPage_ValidateOnBack() As Boolean Implements IWizardPage.ValidateOnBack
+        Get
+            Return ValidateOnBack
+        End Get
+    End Property
+
+    Private Sub IWizardPage_Load() Implements IWizardPage.Load
+        Load()
+    End Sub
+
+    Private Sub IWizardPage_Save() Implements IWizardPage.Save
+        Save()
+    End Sub
+
+    Private Sub IWizardPage_UpdateDisplay() Implements IWizardPage.UpdateDisplay
+        Load()
+    End Sub
+
+    Private Function IWizardPage_ValidateView() As Boolean Implements IWizardPage.ValidateView
+        Return Validate()
+    End Function
+
+    ''' <summary>The page's title, as the bulk export version page's designer sets it.</summary>
+    Protected Sub SetPageTitle(ByVal title As String)
+        Me.Title = title
+    End Sub
+
+    ''' <summary>The page's font: the named family at the designers' 8.25 point size.</summary>
+    Protected Sub SetPageFont(ByVal fontName As String)
+        Me.Font = New System.Drawing.Font(fontName, 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+    End Sub
+
+End Class
+
+End Namespace

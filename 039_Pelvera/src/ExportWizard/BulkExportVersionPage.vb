@@ -70,11 +70,11 @@ Friend Class BulkExportVersionPage
             ' There is no Case Else, so an option outside these four leaves every radio unchecked,
             ' and a later Save then writes CurrentVersion.
             Select Case versionOption.option
-                Case Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.LatestVersion
+                Case Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.LastMajorAndMinor
                     Me.FirstVersionRadio.Checked = True
                 Case Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.AllVersion
                     Me.SecondVersionRadio.Checked = True
-                Case Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.MajorVersion
+                Case Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.LastMajor
                     Me.ThirdVersionRadio.Checked = True
                 Case Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.CurrentVersion
                     Me.FourthVersionRadio.Checked = True
@@ -94,11 +94,11 @@ Friend Class BulkExportVersionPage
     Public Overrides Sub Save() Implements Wizard.IWizardPage.Save
         Try
             If Me.FirstVersionRadio.Checked Then
-                versionOption.option = Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.LatestVersion
+                versionOption.option = Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.LastMajorAndMinor
             ElseIf Me.SecondVersionRadio.Checked Then
                 versionOption.option = Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.AllVersion
             ElseIf Me.ThirdVersionRadio.Checked Then
-                versionOption.option = Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.MajorVersion
+                versionOption.option = Pelvera.XPlica.Exporting.Model.BulkExportVersionOption.BulkExportVersion.LastMajor
             Else
                 ' Reached when none of the first three radios is checked, including when no radio
                 ' is checked at all, so an unset page saves CurrentVersion.
