@@ -160,3 +160,14 @@ Partial Public Class WizardPageBase
 End Class
 
 End Namespace
+
+Namespace usynL
+
+''' <summary>The page's key as the export template wizard's source site page's designer sets it.</summary>
+Partial Public Class WizardPageBase
+
+    Public Property Key() As String
+
+End Class
+
+End Namespace

@@ -108,3 +108,12 @@ Namespace WizardFramework
     End Class
 
 End Namespace
+
+Namespace usynL
+
+    ''' <summary>The button flags under the name the export template wizard's destination site page implements them by.</summary>
+    Public Interface IConnectionPage
+        Inherits IWizardViewTransition
+    End Interface
+
+End Namespace
