@@ -60,7 +60,7 @@ Namespace FormsSoapProxies
         ''' The flag is read whenever a request is built, so it applies only to later requests.
         ''' Unset, it is False.
         ''' </summary>
-        Public WriteOnly Property IncludeFormsAuthAcceptedHeader() As Boolean
+        Public WriteOnly Property IncludeFormsAuthAcceptedHeader() As Boolean Implements IFormsServiceContract.IncludeFormsAuthAcceptedHeader
             Set(value As Boolean)
                 includeFormsAuthAcceptedHeaderField = value
             End Set

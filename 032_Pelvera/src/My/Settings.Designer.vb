@@ -126,6 +126,15 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Forms.asmx")>
+        Public ReadOnly Property Pelvera_SharePoint_Remoting_FormsManagement_Forms() As String
+            Get
+                Return CType(Me("Pelvera_SharePoint_Remoting_FormsManagement_Forms"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
          Global.System.Configuration.DefaultSettingValueAttribute("http://localhost/_vti_bin/Meetings.asmx")>
         Public ReadOnly Property Pelvera_SharePoint_Remoting_MeetingsManagement_Meetings() As String
             Get

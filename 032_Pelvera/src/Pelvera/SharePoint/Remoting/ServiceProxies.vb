@@ -1,5 +1,5 @@
-' SOAP proxies of SharePoint's People, Permissions, Authentication and Forms web services, the
-' client side that the files call and do not hold, in the form of the other proxies of this part.
+' SOAP proxies of SharePoint's People, Permissions and Authentication web services, the client side that the files
+' call and do not hold, in the form of the other proxies of this part; the Forms proxy is the first commit's FormsSoapClient.
 
 Namespace Pelvera.SharePoint.Remoting.PeopleManagement
 
@@ -126,43 +126,10 @@ End Namespace
 
 Namespace Pelvera.SharePoint.Remoting.FormsManagement
 
-    <System.Diagnostics.DebuggerStepThroughAttribute(),
-     System.ComponentModel.DesignerCategoryAttribute("code"),
-     System.Web.Services.WebServiceBindingAttribute(Name:="FormsSoap", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/")>
+    ''' <summary>The Forms web service proxy: the first commit's FormsSoapProxies.FormsSoapClient (the copy's name), under
+    ''' the name SPList and SoapRequestManager call.</summary>
     Public Class Forms
-        Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
-        Implements Pelvera.SharePoint.Remoting.RequestManagement.IHttpWebRequestConfiguration
-
-        Private includeFormsAuthAcceptedHeaderField As Boolean
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Protected Overrides Function GetWebRequest(ByVal uri As System.Uri) As System.Net.WebRequest
-            Dim request As System.Net.WebRequest = MyBase.GetWebRequest(uri)
-            request.Headers.Add("X-FORMS_BASED_AUTH_ACCEPTED", If(Me.includeFormsAuthAcceptedHeaderField, "t", "f"))
-            Return request
-        End Function
-
-        Public WriteOnly Property IncludeFormsAuthAcceptedHeader() As Boolean Implements Pelvera.SharePoint.Remoting.RequestManagement.IHttpWebRequestConfiguration.IncludeFormsAuthAcceptedHeader
-            Set(ByVal value As Boolean)
-                Me.includeFormsAuthAcceptedHeaderField = value
-            End Set
-        End Property
-
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://schemas.microsoft.com/sharepoint/soap/GetFormCollection", RequestNamespace:="http://schemas.microsoft.com/sharepoint/soap/", ResponseNamespace:="http://schemas.microsoft.com/sharepoint/soap/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>
-        Public Function GetFormCollection(ByVal listName As String) As System.Xml.XmlNode
-            Dim results() As Object = Me.Invoke("GetFormCollection", New Object() {listName})
-            Return CType(results(0), System.Xml.XmlNode)
-        End Function
-
-        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://schemas.microsoft.com/sharepoint/soap/GetForm", RequestNamespace:="http://schemas.microsoft.com/sharepoint/soap/", ResponseNamespace:="http://schemas.microsoft.com/sharepoint/soap/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>
-        Public Function GetForm(ByVal listName As String, ByVal formUrl As String) As System.Xml.XmlNode
-            Dim results() As Object = Me.Invoke("GetForm", New Object() {listName, formUrl})
-            Return CType(results(0), System.Xml.XmlNode)
-        End Function
-
+        Inherits Global.FormsSoapProxies.FormsSoapClient
     End Class
 
 End Namespace
