@@ -51,9 +51,10 @@ Namespace ImportModel
         End Function
     End Class
 
-    ''' <summary>The holder of a task's settings: the task wizard's pages (TaskWizard2).</summary>
+    ''' <summary>The holder of a task's settings: the task wizard's navigators (TaskWizard2), to which TaskWizardForm
+    ''' hands the task as an ITaskSettingsReceiver.</summary>
     Public Interface ITaskSettingsOwner
-        Property Tasksettings() As ContentSource
+        Inherits ITaskSettingsReceiver
     End Interface
 
 End Namespace

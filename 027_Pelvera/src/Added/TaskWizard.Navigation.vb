@@ -126,8 +126,8 @@ Namespace AppEnvironmentHost
             _containerPanel.Controls.Add(page)
             page.Activate()
             Dim state As New NavigationState With {
-                .CanGoBack = index > 0 AndAlso page.SupportsBack,
-                .CanGoNext = index < _pages.Count - 1 AndAlso page.SupportsNext,
+                .CanGoBack = index > 0,
+                .CanGoNext = index < _pages.Count - 1,
                 .BannerTitle = page.ViewTitle,
                 .BannerDescription = page.PageDescription,
                 .BannerTitleSequenceNumber = index}
@@ -169,7 +169,7 @@ End Namespace
 
 Namespace ImportModel
 
-    ''' <summary>A navigator the form hands the task's settings to (TaskWizardForm; the navigators implement ITaskSettingsOwner).</summary>
+    ''' <summary>A navigator the form hands the task's settings to (TaskWizardForm; ITaskSettingsOwner, which the navigators implement, inherits it).</summary>
     Public Interface ITaskSettingsReceiver
         Property Tasksettings() As ContentSource
     End Interface
