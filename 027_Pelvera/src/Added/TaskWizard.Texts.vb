@@ -1,17 +1,7 @@
-' What TaskWizard/TaskWizardForm reads and that no file holds: the task types its Load tells apart, its resource
+' What TaskWizard/TaskWizardForm reads and that no file holds: its resource
 ' texts (Resx.GetString: the resource file is not in the first commit, so each text is its key), and the two
 ' settings flags it sets on the task it opens.
 Namespace TaskWizard
-
-    ''' <summary>The task types the wizard opens (the caller sets TaskConfigurator.TaskType to one of them).</summary>
-    Public NotInheritable Class Constants
-        Public Const SourceADSingle As String = NameOf(SourceADSingle)
-        Public Const SourceADMutiple As String = NameOf(SourceADMutiple)
-        Public Const SourceSharePointWorkspace As String = NameOf(SourceSharePointWorkspace)
-        ''' <summary>A copy of a task: the form drops its first character to get the copied task's type.</summary>
-        Public Const DestinationSharePointSite As String = NameOf(DestinationSharePointSite)
-        Public Const DestinationOfSharePointWorkspace As String = NameOf(DestinationOfSharePointWorkspace)
-    End Class
 
     ''' <summary>The wizard's resource texts, by key (placeholders: each is its key).</summary>
     Public NotInheritable Class Resx

@@ -24,7 +24,6 @@ Partial Public Class ColumnMappingPage
     Inherits FormView
 
 
-    Private Property processStatusUpdater As Pelvera.Windows.Application.UI.ProcessStatusUpdater
 
     ''' <summary>
     ''' Turns a stored option from a saved template into the source group name used for a mapping
