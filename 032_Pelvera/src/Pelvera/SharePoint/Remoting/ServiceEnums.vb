@@ -147,6 +147,8 @@ Namespace Pelvera.SharePoint.Remoting.Search
         None
         ' The search service 013's list exporter starts with.
         ManagedSearchService
+        ' 027's SelectItemsDialog designer sets its destination tree so: the standard search service.
+        Search = StandardSearch
     End Enum
 
     Public Enum QueryType

@@ -52,6 +52,8 @@ Namespace Pelvera.Windows.Application.UI
         IsLongProcess = CreateNewThreadEverytime
         ' 039's item selection page (ItemsExportView): a new thread.
         BackgroundWorker = CreateNewThreadEverytime
+        ' 027's SelectItemsDialog runs its listings on one (a new thread).
+        SingleThread = SingleThreadUsage
     End Enum
 
 End Namespace

@@ -730,6 +730,8 @@ Namespace Pelvera.Windows.Application.Utility
             SHARES_VISIBLE_HIDDEN_ADMIN_SPECIAL = 7
             ' 027's SourceBrowserForm lists a server's disk shares so (the visible ones, as 005's ShareDisk).
             Disk = SHARES_VISIBLE
+            ' 027's SelectItemsDialog lists a server's file shares so (the visible disk shares).
+            File = SHARES_VISIBLE
         End Enum
         ''' <summary>
         ''' This will return list of domains available in the network.

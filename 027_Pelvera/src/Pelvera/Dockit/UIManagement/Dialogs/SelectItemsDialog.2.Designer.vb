@@ -1,5 +1,4 @@
 Namespace Pelvera.Dockit.UIManagement.Dialogs
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class SelectItemsDialog
     Inherits System.Windows.Forms.Form
 End Class

@@ -9,7 +9,6 @@ Imports Pelvera.Windows.Application.Logging
 
 Namespace Pelvera.Dockit.UIManagement.Dialogs
 #Region "Source Selection Dialog Class"
-    <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class SelectItemsDialog
         Inherits System.Windows.Forms.Form
         Implements Pelvera.Dockit.Importing.Model.IFilesystemImporttoLibrary, ISPSite

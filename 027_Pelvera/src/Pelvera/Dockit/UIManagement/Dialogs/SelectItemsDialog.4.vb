@@ -143,7 +143,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
         ''' node, every listed item and the favourites, and enumerates nothing. Any other node is
         ''' cleared and enumerated again.
         ''' </summary>
-        Public Sub Reload(ByVal rootNode As TreeNode) Implements IFilesystemImporttoLibrary.Reload
+        Public Sub Reload(ByVal rootNode As TreeNode)
             If Not rootNode Is Nothing Then
                 If String.Equals(rootNode.FullPath, My.Resources.rootNodeName, StringComparison.InvariantCultureIgnoreCase) And rootNode.TreeView Is SourceTreeView Then
                     If MessageBox.Show(My.Resources.reloadCommandConfirmationMessage, My.Resources.warningCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) <> System.Windows.Forms.DialogResult.Yes Then Exit Sub
@@ -340,15 +340,15 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                     If Not System.String.Compare(destinationPath, SelectedNodeDestinationpath, True, System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         Try
                             Dim w As RemoteWeb = Nothing
-                            If DirectCast(DestinationTreeView.SelectedNode, SharePointTreeNode).Type = Security.SecurableObjectType.File Then
+                            If DirectCast(DestinationTreeView.SelectedNode, SharePointTreeNode).Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.File Then
                                 Dim errorMessage As String = String.Empty
                                 w = _Web.RequestManager.GetFileObject(SelectedNodeDestinationpath, errorMessage, Nothing).EnsureWeb(destinationPath)
-                            ElseIf DirectCast(DestinationTreeView.SelectedNode, SharePointTreeNode).Type = Security.SecurableObjectType.Folder Then
+                            ElseIf DirectCast(DestinationTreeView.SelectedNode, SharePointTreeNode).Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.Folder Then
                                 ' A folder node resolves through the URL of the selected node when
                                 ' it has a file child. With no file child, w stays Nothing and the
                                 ' invalid-destination message is shown.
                                 For Each nd As TreeNode In DestinationTreeView.SelectedNode.Nodes
-                                    If DirectCast(nd, SharePointTreeNode).Type = Security.SecurableObjectType.File Then
+                                    If DirectCast(nd, SharePointTreeNode).Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.File Then
                                         Dim errorMessage As String = String.Empty
                                         w = _Web.RequestManager.GetFileObject(SelectedNodeDestinationpath, errorMessage, Nothing).EnsureWeb(destinationPath)
                                         Exit For

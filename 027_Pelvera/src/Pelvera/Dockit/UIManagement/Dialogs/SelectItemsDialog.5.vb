@@ -20,7 +20,6 @@ Imports Pelvera.Dockit.Importing.Model
 Imports System.Linq
 
 Namespace Pelvera.Dockit.UIManagement.Dialogs
-    <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Public Class SelectItemsDialog
         Inherits System.Windows.Forms.Form
         Implements Dockit.Importing.Model.IFilesystemImporttoLibrary
@@ -241,7 +240,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             End If
         End Sub
 
-        Public Property IsDirty() As Boolean Implements Dockit.Importing.Model.IFilesystemImporttoLibrary.IsDirty
+        Public Property IsDirty() As Boolean
             Get
                 Return Me._isDirty
             End Get
@@ -551,7 +550,6 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             GridView.LockWindowUpdate(System.IntPtr.Zero)
         End Sub
 
-        Private Delegate Sub ClearNodes()
         Private Sub ExpandFavNode(ByVal favNode As TreeNode, ByVal blnAddTree As Boolean, ByVal currentlistview As ListView)
             ' Invoke clears the favourite's children on the thread that owns the tree.
             SourceTreeView.Invoke(New ClearNodes(AddressOf favNode.Nodes.Clear))
@@ -695,11 +693,11 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
         End Sub
 
         ' Caching user selection of target fields.
-        Public Property SelectedTargetFields() As Dictionary(Of String, Dockit.Importing.Model.TargetField) Implements Dockit.Importing.Model.IFilesystemImporttoLibrary.SelectedTargetFields
+        Public Property SelectedTargetFields() As Dictionary(Of String, Pelvera.SharePoint.Lists.ListField)
             Get
                 Return _selectedTargetFields
             End Get
-            Set(ByVal value As Dictionary(Of String, Dockit.Importing.Model.TargetField))
+            Set(ByVal value As Dictionary(Of String, Pelvera.SharePoint.Lists.ListField))
                 _selectedTargetFields = value
             End Set
         End Property
@@ -716,7 +714,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
         ''' </summary>
         Private _isDirty As Boolean = True
         Private _IsModifiedCollection As Boolean = False
-        Private _selectedTargetFields As New Dictionary(Of String, Dockit.Importing.Model.TargetField)
+        Private _selectedTargetFields As New Dictionary(Of String, Pelvera.SharePoint.Lists.ListField)
         Private _totalItemsCount As Long = 0
         Private _updateCollection As New Dictionary(Of Dockit.Importing.Model.keyRole, Dockit.Importing.Model.UpdateInfo)
 

@@ -97,7 +97,7 @@ namespace Pelvera.Dockit.Importing.Model.IO
     /// <summary>
     /// Folder helpers of the importer model; missing from the first commit, written from their callers.
     /// </summary>
-    public static class Directory
+    public static partial class Directory
     {
         public static List<string> GetFolders(string path, SearchOption searchOption)
         {
