@@ -2,8 +2,8 @@
 ' commit holds, written from what its five halves and its designer call: its task settings and web, the names of its
 ' processes and nodes, the icon helpers over the shell's SHGetFileInfo, the totals of the items chosen, and the
 ' constants, enums and resource names its halves read (texts are placeholders: their own names). The destination
-' tree (DestinationTreeView over the Repositories.Sharepoint.Management views) is written beside it: the dialog's
-' settings of the site tree, loaded through 032's SPTreeView.
+' tree (DestinationTreeView over the Repositories.Sharepoint.Management views) is written beside it: the destination
+' web and its libraries, with the settings the dialog's designer sets.
 Imports System.Runtime.InteropServices
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.Windows.Application.Logging
@@ -91,9 +91,9 @@ End Namespace
 
 Namespace Pelvera.Dockit.Repositories.Sharepoint.Management
 
-    ''' <summary>A web node of the domain view.</summary>
+    ''' <summary>The web node of the domain view (the root: the destination web).</summary>
     Public Class SharepointWebModelNode
-        Inherits System.Windows.Forms.TreeNode
+        Inherits Pelvera.Dockit.UIManagement.Dialogs.SharePointTreeNode
     End Class
 
 End Namespace
@@ -101,11 +101,12 @@ End Namespace
 Namespace Pelvera.Dockit.Repositories.Sharepoint.Management.Views
 
     ''' <summary>
-    ''' The domain view of a SharePoint site: 032's site tree, rooted at SiteUrl and browsed through
-    ''' NetworkCredentialsManager, with the settings that the dialog's designer sets.
+    ''' The domain view of a SharePoint site: the destination web (SitePath, as its connection hands it in) as the root,
+    ''' its libraries below it, each node with its address, id and site. The other settings are the ones the dialog's
+    ''' designer sets.
     ''' </summary>
     Public Class SharepointDomainView
-        Inherits Pelvera.SharePoint.Remoting.UI.SPTreeView
+        Inherits System.Windows.Forms.TreeView
 
         Public Property AdminCenterUrl As String
         Public Property EnableCheckBoxes As Boolean
@@ -123,6 +124,7 @@ Namespace Pelvera.Dockit.Repositories.Sharepoint.Management.Views
         Public Property RootSiteUrl As String
         Public Property SearchContext As Object
         Public Property SearchFilter As String
+        Public Property SearchServiceType As Pelvera.SharePoint.Remoting.Search.SearchServiceType
         Public Property selectedSiteList As List(Of String) = New List(Of String)
         Public Property ShowCheckBoxes As Boolean
         Public Property SPConnection As Object
@@ -142,12 +144,20 @@ Namespace Pelvera.Dockit.Repositories.Sharepoint.Management.Views
             End Get
         End Property
 
-        ''' <summary>Builds the tree from SiteUrl through the credentials manager.</summary>
+        ''' <summary>Builds the tree: the web at SiteUrl and, when LoadLists is set, its libraries.</summary>
         Public Sub LoadDomainView()
-            RequestManager = If(NetworkCredentialsManager IsNot Nothing, NetworkCredentialsManager.Connection, Nothing)
-            RootUrl = SiteUrl
+            Nodes.Clear()
             CheckBoxes = ShowCheckBoxes AndAlso EnableCheckBoxes
-            Load()
+            If String.IsNullOrEmpty(SiteUrl) Then Return
+            Dim root As New SharepointWebModelNode() With {.Text = SiteUrl, .Url = SiteUrl, .Site = SiteUrl,
+                .Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.Web}
+            If SitePath IsNot Nothing AndAlso LoadLists Then
+                For Each list As Pelvera.Dockit.RemoteList In SitePath.Lists
+                    root.Nodes.Add(New Pelvera.Dockit.UIManagement.Dialogs.SharePointTreeNode() With {.Text = list.Title, .Url = list.Url,
+                        .ItemID = list.ID, .Site = SiteUrl, .Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.List})
+                Next
+            End If
+            Nodes.Add(root)
         End Sub
 
     End Class
@@ -265,8 +275,11 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             End Get
         End Property
 
-        ''' <summary>The grid column of the run's execution details (hidden while items are chosen).</summary>
-        Private Const ExecutionDetails As String = NameOf(ExecutionDetails)
+        ''' <summary>
+        ''' The grid column of an item's details as the run counts them (its size; the files and folders columns beside
+        ''' it): ContentSize, the column the dialog fills with SetDataValues and hides while items are chosen.
+        ''' </summary>
+        Private Const ExecutionDetails As String = "ContentSize"
 
         ' Win32 shell file information (GetFileType, GetIcon).
         Private Const MAX_PATH As Integer = 260
@@ -357,6 +370,21 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             End If
             ShowDataGridvalues()
             CalculateAndDisplay()
+        End Sub
+
+        ''' <summary>Adds the selected source items to the task, under the destination typed or chosen.</summary>
+        Private Sub Add_Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Add_Button.Click
+            ShowProcessStatusDialog(SourceTreeView.SelectedNode, ProcessAddItemsToImport)
+        End Sub
+
+        ''' <summary>Removes every chosen item from the task.</summary>
+        Private Sub btnRemoveAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRemoveAll.Click
+            ShowProcessStatusDialog(Nothing, ProcessRemoveItemsFromImport)
+        End Sub
+
+        ''' <summary>Counts the size of the chosen items again.</summary>
+        Private Sub ButtonRecalculate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonRecalculate.Click
+            ShowProcessStatusDialog(Nothing, ProcessCalculateTotalCount)
         End Sub
 
         Private Sub AddSourceRoot(ByVal name As String, ByVal text As String, ByVal imageKey As String)
