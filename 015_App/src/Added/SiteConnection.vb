@@ -185,6 +185,27 @@ Namespace AppEnvironment
             Return GetProfiles(sortAsListed)
         End Function
 
+        ' The single sign-on credentials page's names (MetadataExportPages/SingleSignOnCredentialsPage, ProfileStore).
+        Public Shared Function CredentialExists(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function AddCredential(ByVal profileName As String, ByVal password As String) As Boolean
+            Return AddProfile(profileName, password)
+        End Function
+
+        Public Shared Function AddCredentialPassword(ByVal profileName As String, ByVal password As String) As Boolean
+            Return UpdateProfile(profileName, password)
+        End Function
+
+        Public Shared Function GetCredential(ByVal profileName As String) As NetworkCredential
+            Return TryCast(GetNetworkCredential(profileName), NetworkCredential)
+        End Function
+
+        Public Shared Function GetCredentialUserNames(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
         ' The schedule page's names (ProfileExists, ReadProfileList, the default profile).
         Public Shared Function ProfileExists(ByVal profileName As String) As Boolean
             Return IsProfileExists(profileName)

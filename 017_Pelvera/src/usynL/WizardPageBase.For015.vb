@@ -39,6 +39,11 @@ Partial Public Class WizardPageBase
         ShowErrorMessage(targetControl, message, caption, buttons, icon)
     End Sub
 
+    ''' <summary>The single sign-on credentials page's name for NotifyStateChanged.</summary>
+    Protected Sub StateChanged()
+        NotifyStateChanged()
+    End Sub
+
     ''' <summary>The version options page's name for ShowWarning.</summary>
     Protected Sub ShowInvalidControl(ByVal targetControl As Control, ByVal message As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon)
         ShowErrorMessage(targetControl, message, caption, buttons, icon)
