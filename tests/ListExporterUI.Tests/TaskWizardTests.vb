@@ -32,4 +32,17 @@ Public Class TaskWizardTests
         Assert.IsType(Of App.Export.Forms.ExportOptionsPage3)(shownPage)
     End Sub
 
+    <Fact>
+    Public Sub LauncherNewTaskOpensTheSameWizard()
+        Dim shownPage As Control = Nothing
+        Using window As New App.Forms.MainForm()
+            TaskManagerDialogTests.ClickAndAnswer(Of TaskWizard.TaskWizardForm)(window.MainToolStripButton_CopyTask,
+                Sub(wizard)
+                    shownPage = PageShownIn(wizard)
+                    wizard.DialogResult = DialogResult.OK
+                End Sub)
+        End Using
+        Assert.IsType(Of App.Export.Forms.ExportOptionsPage3)(shownPage)
+    End Sub
+
 End Class
