@@ -61,6 +61,10 @@ namespace Pelvera.SPListX.Exporting.Model
     {
         /// <summary>Whether the online site is reached through the browser's active sign-in (015's site page sets it).</summary>
         public bool UseIEWebAuth { get; set; }
+
+        /// <summary>The same flag under the source site page's name (015 MetadataExportPages/SourceSitePage): the online portal's sign-in was active.</summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool msOnPortelLoad { get { return UseIEWebAuth; } set { UseIEWebAuth = value; } }
     }
 }
 

@@ -36,9 +36,22 @@ Namespace MetadataExportPages
         Public Shared Sub ProvideValuesForUserCredentials(ByVal profileName As String, ByRef userName As String, ByRef domainName As String)
             AppEnvironment.AppPaths.GetUserDomain(profileName, userName, domainName)
         End Sub
+        Public Shared Sub SetFormatedUserInfo(ByVal profileName As String, ByRef userName As String, ByRef domainName As String)
+            ProvideValuesForUserCredentials(profileName, userName, domainName)
+        End Sub
+        ''' <summary>The folder the favorites are kept in (AppPaths.GetWorkingDirectory).</summary>
+        Public Shared Function GetDataDirectoryPath() As String
+            Return AppEnvironment.AppPaths.GetWorkingDirectory()
+        End Function
+        Public Shared Function GetPipeName() As String
+            Return AppEnvironment.AppPaths.GetPipeName()
+        End Function
         ''' <summary>The folder of the program's help: the first commit names none, so it is empty.</summary>
         Public Shared Function GetHelpFilePath() As String
             Return String.Empty
+        End Function
+        Public Shared Function GetApplicationPath() As String
+            Return GetHelpFilePath()
         End Function
     End Class
 

@@ -14,6 +14,8 @@ Namespace usynL
         Inherits ProcessStatusReporter
 
         Public Event ProcessStopAction(ByVal sender As Object, ByVal e As ActionEventArgs)
+        ''' <summary>The same work under the source site page's name, with its key and argument (027's usynL.ProgressEventArgs).</summary>
+        Public Event DoWork(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
@@ -22,6 +24,21 @@ Namespace usynL
         ''' <summary>Shows the status dialog over the owner and raises ProcessStopAction on its worker.</summary>
         Public Sub StartProcess(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
             Run(owner, key, argument)
+        End Sub
+
+        Public Sub RunProcess(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        ''' <summary>Disables the status dialog's controls while the work runs (True) and enables them again (False).</summary>
+        Public Sub DisabledControls(ByVal disabled As Boolean)
+            Dim statusForm As Form = Dialog
+            If statusForm Is Nothing OrElse statusForm.IsDisposed Then Return
+            If statusForm.InvokeRequired Then
+                statusForm.BeginInvoke(New Action(Sub() statusForm.Enabled = Not disabled))
+            Else
+                statusForm.Enabled = Not disabled
+            End If
         End Sub
 
         Public Sub SetMarqueeProgress(ByVal marquee As Boolean)
@@ -38,6 +55,7 @@ Namespace usynL
 
         Private Sub OnStatusProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
             RaiseEvent ProcessStopAction(sender, New ActionEventArgs(e.Key))
+            RaiseEvent DoWork(sender, New ProgressEventArgs(e.Key, e.Argument))
         End Sub
 
     End Class
@@ -101,7 +119,7 @@ Public Class CredentialResolver
     ''' the 015 files name no parity value, so the empty one goes in and a refusal reaches the page as its error).
     ''' </summary>
     Public Function CreateSharePointWeb(ByVal url As String, ByVal requestParity As String, ByVal updater As usynL.StatusUpdater) As SiteWebContext
-        updater.SetMessage(url)
+        If updater IsNot Nothing Then updater.SetMessage(url)
         Dim manager As New HttpRequestManager(credential, requestParity, authenticationMode, provider, owner)
         Return New SiteWebContext(url, manager)
     End Function
@@ -203,6 +221,19 @@ Namespace AppEnvironment
         End Function
 
         Public Shared Function GetCredentialUserNames(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
+        ' The source site page's names (MetadataExportPages/SourceSitePage).
+        Public Shared Function Exists(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function UpdatePassword(ByVal profileName As String, ByVal password As String) As Boolean
+            Return UpdateProfile(profileName, password)
+        End Function
+
+        Public Shared Function GetProfileArray(ByVal sortAsListed As Boolean) As String()
             Return GetProfiles(sortAsListed)
         End Function
 

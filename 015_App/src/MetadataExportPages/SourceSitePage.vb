@@ -97,7 +97,7 @@ Public Class SourceSitePage
 
     Public Overrides Sub Load()
         Try
-            currentTaskSettings = CType(Navigator, IWizardNavigator).TaskSettings
+            currentTaskSettings = CType(Navigator, IExportTaskContext).TaskSettings
             provider = currentTaskSettings.SourceSite.Provider
             isMSOnline = False
 
@@ -312,7 +312,7 @@ Public Class SourceSitePage
                 saveFavorites()
             End If
 
-            CType(Navigator, IWizardNavigator).Web = siteWeb
+            CType(Navigator, IExportTaskContext).Web = siteWeb
         Catch ex As Exception
             AppServices.GetLogger().WriteToLog(ResourceStrings.ValidateUrlLogSource(), ResourceStrings.SaveAuthenticationLogMessage(), ex.Message)
         Finally
