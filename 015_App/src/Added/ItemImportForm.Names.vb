@@ -23,9 +23,17 @@ Public Module ItemImportFormNames
         Return node.AbsoluteUrl
     End Function
 
+    <Extension()> Public Function NodeUrl(ByVal node As SPTreeNode) As String
+        Return node.AbsoluteUrl
+    End Function
+
     ' --- 032 SPWeb: the connected site ---
     <Extension()> Public Function GetSiteUrl(ByVal web As SPWeb) As String
         Return web.Url
+    End Function
+
+    <Extension()> Public Function WebId(ByVal web As SPWeb) As Guid
+        Return web.ID
     End Function
 
     <Extension()> Public Function SiteUrl(ByVal web As SPWeb) As String
@@ -80,9 +88,8 @@ Public Module ItemImportFormNames
         query.StartAt = Math.Max(pageNumber - 1, 0) * query.RowLimit + 1
     End Sub
 
-    ''' <summary>The task's result type (032 UI enum) as the query's (032 Search enum): the same members in the same order.</summary>
-    <Extension()> Public Sub SetResultType(ByVal query As Search.Query, ByVal resultType As UI.SearchResultType)
-        query.ResultType = CType(CInt(resultType), Search.SearchResultType)
+    <Extension()> Public Sub SetResultType(ByVal query As Search.Query, ByVal resultType As Search.SearchResultType)
+        query.ResultType = resultType
     End Sub
 
     <Extension()> Public Sub SetIncludeRelevantResults(ByVal query As Search.Query, ByVal include As Boolean)
@@ -150,6 +157,11 @@ Public Module ItemImportFormNames
         Return manager.Soap
     End Function
 
+    ''' <summary>The search address dialog's connection (HttpRequestManager.Connect with its status reporter).</summary>
+    <Extension()> Public Function ConnectToSPSite(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProcessStatusReporter) As SPWeb
+        Return manager.Connect(url, fileUrl)
+    End Function
+
     ''' <summary>Connects with the items editor's status reporter (its own messages show; the connection reports none).</summary>
     <Extension()> Public Function Connect(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProcessStatusReporter) As SPWeb
         Return manager.Connect(url, fileUrl)
@@ -196,6 +208,43 @@ Public Module ItemImportFormNames
         Return field.Hidden
     End Function
 
+    ' --- 032 search rule items as the search rule page reads them ---
+    <Extension()> Public Function PropertyType(ByVal condition As SubRuleInfo) As String
+        Return condition.Type
+    End Function
+
+    <Extension()> Public Function GetSearchParams(ByVal dialog As SearchTunerDialog) As SearchRules
+        Return dialog.SearchRules
+    End Function
+
+    ' --- a search result (032 SearchRequestResult) as the trial search's collector reads it ---
+    <Extension()> Public Function GetSearchResult(ByVal result As Search.SearchRequestResult) As Search.SearchRequestResult
+        Return result
+    End Function
+
+    ''' <summary>Where the result is: its address.</summary>
+    <Extension()> Public Function GetLocationUrls(ByVal result As Search.SearchRequestResult) As String
+        Return result.Path
+    End Function
+
+    ''' <summary>032's results carry no multi-valued fields: none.</summary>
+    <Extension()> Public Function GetMultipleValuefields(ByVal result As Search.SearchRequestResult) As String()
+        Return New String() {}
+    End Function
+
+    <Extension()> Public Function GetSearchCountInServer(ByVal result As Search.SearchRequestResult) As Long
+        Return result.ItemCount
+    End Function
+
+    ' --- 015 status reporter as the trial search's collector calls it ---
+    <Extension()> Public Function IsSearchWaitCancel(ByVal reporter As usynL.ProcessStatusReporter) As Boolean
+        Return reporter.IsCancelRequested
+    End Function
+
+    <Extension()> Public Sub Reset(ByVal reporter As usynL.ProcessStatusReporter)
+        reporter.ResetCancel()
+    End Sub
+
     ' --- 013 TaskSettings: the task's type and its tables of items to export ---
     <Extension()> Public Function GetObjectType(ByVal task As TaskSettings) As String
         Return task.GetExportMode()
@@ -211,6 +260,11 @@ Public Module ItemImportFormNames
 
     ''' <summary>The task's items to export (013 TaskSettings.ExportItems).</summary>
     <Extension()> Public Function ContentSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    ''' <summary>The search export page's name for the task's items to export.</summary>
+    <Extension()> Public Function GetContent(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
     End Function
 
@@ -244,6 +298,10 @@ Public Module ItemImportFormNames
         items.DeleteRow(CStr(itemId), CStr(location))
     End Sub
 
+    <Extension()> Public Sub RemoveRowForFileSystem(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String)
+        items.DeleteRow(itemId, location)
+    End Sub
+
     ''' <summary>Gives the item a new export location (the editor's change-location).</summary>
     <Extension()> Public Sub AddNewRow(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String, ByVal newLocation As String)
         items.UpdateValue(itemId, location, newLocation)
@@ -275,6 +333,11 @@ Public Module ItemImportFormNames
         Return e.GetStatusKey()
     End Function
 
+    ''' <summary>The key of the work the status dialog runs (027's usynL.ProgressEventArgs: its process name).</summary>
+    <Extension()> Public Function GetProcessUniqueIdentifier(ByVal e As usynL.ProgressEventArgs) As String
+        Return e.ProcessName
+    End Function
+
 End Module
 
 ''' <summary>The address of the web that holds a page (032 SPSite.GetWebUrl).</summary>
@@ -297,6 +360,11 @@ Public NotInheritable Class AppConfiguration
 
     Public Shared Function GetApplicationName() As String
         Return ApplicationInfo.ProductName
+    End Function
+
+    ''' <summary>What the search address dialog hands to the request manager in the same place (the program's name).</summary>
+    Public Shared Function GetCurrentSTSCredentials() As String
+        Return GetApplicationName()
     End Function
 
 End Class
@@ -404,6 +472,19 @@ Namespace ConfigHelpers
 
         Public Shared Function GetCurrentNetworkCredential() As NetworkCredential
             Return CredentialCache.DefaultNetworkCredentials
+        End Function
+
+        ' The search address dialog's names for the same.
+        Public Shared Function IsExistDomainUserName(ByVal userName As String) As Boolean
+            Return IsTrialUserAdded(userName)
+        End Function
+
+        Public Shared Function GetCurrentCredentialUserString() As String
+            Return GetEncryptedCurrentSignedInUserName()
+        End Function
+
+        Public Shared Function GetCurrentCredential() As NetworkCredential
+            Return GetCurrentNetworkCredential()
         End Function
 
     End Class
@@ -540,6 +621,124 @@ Namespace ActivityReports
 
         ''' <summary>The field whose value tags the item's folders (kept as the page gives it).</summary>
         Public Property FolderTag As String
+
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The status updater under the search export page's names (its work event, title, running bar, parent).</summary>
+    Partial Public Class StatusUpdater
+
+        Public Event StatusUpdateCanceled(ByVal sender As Object, ByVal e As ProgressEventArgs)
+
+        Public Sub SetTitle(ByVal statusText As String)
+            UpdateStatus(statusText)
+        End Sub
+
+        Public WriteOnly Property ReportIndeterminedProgress As Boolean
+            Set(ByVal value As Boolean)
+                ProgressMarquee = value
+            End Set
+        End Property
+
+        ''' <summary>Shows the status dialog over the owner and raises StatusUpdateCanceled with the key on its worker.</summary>
+        Public Sub AddOrRemove(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        ''' <summary>The status dialog, the owner of the messages shown while it runs.</summary>
+        Public Function GetParentWin32Win32Handle() As IWin32Window
+            Return Dialog
+        End Function
+
+        Private Sub OnAddOrRemove(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent StatusUpdateCanceled(sender, New ProgressEventArgs(e.Key, e.Argument))
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The status reporter under the search address dialog's names (its work event, busy flag, text, progress area).</summary>
+    Partial Public Class ProcessStatusReporter
+
+        Public Event DoSomeProcess(ByVal sender As Object, ByVal e As ActionEventArgs)
+
+        Public WriteOnly Property DatasInProcess As Boolean
+            Set(ByVal value As Boolean)
+                ProgressMarquee = value
+            End Set
+        End Property
+
+        Public WriteOnly Property ProcessText As String
+            Set(ByVal value As String)
+                UpdateStatus(value)
+            End Set
+        End Property
+
+        Public WriteOnly Property ProgressAreaVisible As Boolean
+            Set(ByVal value As Boolean)
+                ProgressVisible = value
+            End Set
+        End Property
+
+        Public Sub PerformTask(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Private Sub OnPerformTask(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent DoSomeProcess(sender, New ActionEventArgs(e.Key))
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace ItemImport
+
+    Partial Public Class SearchUrlForm
+
+        ''' <summary>The site connector and the connected web of the search address dialog.</summary>
+        Private oProvider As ITreeViewEventHandler
+        Private PSearchcriteria As Pelvera.SharePoint.Remoting.SPWeb
+
+    End Class
+
+End Namespace
+
+Namespace AppEnvironment
+
+    ''' <summary>The search export page's folders: its data folder (where the favorites are kept) and the program's folder.</summary>
+    Partial Public Class AppPaths
+
+        Public Shared Function DataPath() As String
+            Return ConfigHelpers.AppDataPaths.GetLocalStoragePath()
+        End Function
+
+        Public Shared Function InstallPath() As String
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace SettingsStorage
+
+    ''' <summary>The search export page's names for the XML settings store.</summary>
+    Partial Public Class SettingsFileStore(Of T As Class)
+
+        Public Shared Function DeserializeFromXmlFile(ByVal filePath As String) As T
+            Return LoadFromXml(filePath)
+        End Function
+
+        Public Shared Sub SerializeToXmlFile(ByVal settings As T, ByVal filePath As String)
+            SaveToXml(settings, filePath)
+        End Sub
 
     End Class
 
