@@ -116,6 +116,7 @@ namespace SharePointServer
             d["search.asmx"] = SearchService.Invoke;
             d["spsearch.asmx"] = SearchService.Invoke;
             d["taxonomyclientservice.asmx"] = TaxonomyClientService.Invoke;
+            d["forms.asmx"] = FormsService.Invoke;
             return d;
         }
 

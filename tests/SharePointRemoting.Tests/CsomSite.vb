@@ -77,7 +77,7 @@ Public NotInheritable Class CsomSite
         End Using
     End Sub
 
-    Private Shared Function FreePort() As Integer
+    Friend Shared Function FreePort() As Integer
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
         Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
