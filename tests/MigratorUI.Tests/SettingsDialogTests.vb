@@ -2,6 +2,9 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports Pelvera.XPlica
 
+' The classes open windows and share the program data folder: run them one after the other.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Job 6 of the migrator UI (039): the proxy and agent settings dialogs save what the task runner (018's TaskRunnerCore)
 ' reads back from the configuration folder. The program data root is a folder of this test's own.
 Public Class SettingsDialogTests
