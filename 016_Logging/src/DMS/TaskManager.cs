@@ -73,6 +73,15 @@ namespace Pelvera.DMS
 		}
 
 		/// <summary>
+		/// Splits an account (DOMAIN\user) into its user and domain names, as 022's credential control asks the task
+		/// manager for them: the profile store's split (ProfileManagerBase.SplitUserAndDomain).
+		/// </summary>
+		public static bool GetUserAndDomainName(string account, ref string userName, ref string domainName)
+		{
+			return ProfileManagerBase.SplitUserAndDomain(account, ref userName, ref domainName);
+		}
+
+		/// <summary>
 		/// True when a task of this name is saved in the tasks folder.
 		/// </summary>
 		public static bool IsTaskExists(string taskName)
