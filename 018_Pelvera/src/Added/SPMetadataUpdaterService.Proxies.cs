@@ -91,6 +91,12 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         [SoapDocumentMethod(Ns + "HasUniqueRoleAssignments", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public bool HasUniqueRoleAssignments(string listUrl) { return (bool)Invoke("HasUniqueRoleAssignments", new object[] { listUrl })[0]; }
 
+        // The finder filters of a business data column's entity (the service's GetBdcFilters; 022's BDC record picker,
+        // through 023's BdcRecordEnumerator).
+        [SoapHeader("SPMetadataFetcherHeaderValue")]
+        [SoapDocumentMethod(Ns + "GetBdcFilters", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public string[] GetBdcFilters(string url, Guid listGuid, string fieldName) { return (string[])Invoke("GetBdcFilters", new object[] { url, listGuid, fieldName })[0]; }
+
         // An external-data record by its encoded identifier (TaskRunnerCore.19).
         [SoapHeader("SPMetadataFetcherHeaderValue")]
         [SoapDocumentMethod(Ns + "GetLobRecordByID", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]

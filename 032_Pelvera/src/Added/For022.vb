@@ -235,3 +235,203 @@ Namespace Pelvera.SharePoint.Remoting
     End Class
 
 End Namespace
+
+' The names under which 022's metadata options dialog (MetadataOptionsDialog) and its value pickers
+' (CustomMetadataValuesDialog, TaxonomySearchDialog, BdcRecordsViewerDialog) read the connection, the web, the field
+' and a picked principal: the same meanings of 032's model.
+Namespace Pelvera.SharePoint.Remoting.RequestManagement
+
+    Partial Public Class HttpRequestManager
+
+        ''' <summary>The folder where the connection keeps its downloads (LocalTempStoragePath).</summary>
+        Public Property TempFolder As String
+            Get
+                Return LocalTempStoragePath
+            End Get
+            Set(value As String)
+                LocalTempStoragePath = value
+            End Set
+        End Property
+
+        ''' <summary>Whether the connection goes through the client object model (UseCsomApi).</summary>
+        Public Property UseCsom As Boolean
+            Get
+                Return UseCsomApi
+            End Get
+            Set(value As Boolean)
+                UseCsomApi = value
+            End Set
+        End Property
+
+        ''' <summary>The web at url (Connect); fileUrl gets the part of url below the web.</summary>
+        Public Function GetConnectedWeb(ByVal url As String, ByRef fileUrl As String, ByVal updater As ProcessStatusUpdater) As SPWeb
+            Return Connect(url, fileUrl, updater)
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting
+
+    Partial Public Class SPWeb
+
+        ''' <summary>The server's version (Version).</summary>
+        Public ReadOnly Property ServerInfo As SPVersion
+            Get
+                Return Version
+            End Get
+        End Property
+
+        ''' <summary>The web's URL, by which the pickers open their services.</summary>
+        Public ReadOnly Property RootWebAsAnonymous As String
+            Get
+                Return Url
+            End Get
+        End Property
+
+    End Class
+
+    Partial Public Class SPList
+
+        ''' <summary>The list's ID, as the term picker hands it to the server service.</summary>
+        Public ReadOnly Property FieldId As Guid
+            Get
+                Return ID
+            End Get
+        End Property
+
+    End Class
+
+    Partial Public Class SPField
+
+        ''' <summary>The value the options dialog offers for the field before one is typed: the column's default value.</summary>
+        Public ReadOnly Property UserSetValue As String
+            Get
+                Return DefaultValue
+            End Get
+        End Property
+
+        Public Function GetDisplayValue() As String
+            Return DefaultValue
+        End Function
+
+        ''' <summary>The choices of a choice field.</summary>
+        Public ReadOnly Property Values As System.Collections.Specialized.StringCollection
+            Get
+                Return Choices
+            End Get
+        End Property
+
+        ''' <summary>The field's type name (Type), e.g. TaxonomyFieldTypeMulti.</summary>
+        Public ReadOnly Property FieldType As String
+            Get
+                Return Type
+            End Get
+        End Property
+
+        ''' <summary>The list the field belongs to.</summary>
+        Public ReadOnly Property FieldOwner As SPList
+            Get
+                Return ParentList
+            End Get
+        End Property
+
+        ''' <summary>The field's internal name, by which the server service finds it in its list.</summary>
+        Public ReadOnly Property FieldId As String
+            Get
+                Return InternalName
+            End Get
+        End Property
+
+        ''' <summary>The terms of the field's term set whose label starts with label (CollectTerms).</summary>
+        Public Function GetAllTermsByLabel(ByVal label As String) As List(Of TaxonomyServiceConsumer.TermDetails)
+            Return CollectTerms(label)
+        End Function
+
+        ''' <summary>A business data column's name of the external field it shows (BdcField).</summary>
+        Public ReadOnly Property PropertyFieldName As String
+            Get
+                Return BdcField
+            End Get
+        End Property
+
+        ''' <summary>A business data column's identity field, which holds the record's encoded id (RelatedField).</summary>
+        Public ReadOnly Property EncodedPropertyFieldKey As String
+            Get
+                Return RelatedField
+            End Get
+        End Property
+
+        ''' <summary>A business data column's secondary fields (BdcSecondaryFields), none when the schema names none.</summary>
+        Public ReadOnly Property AssociatedProperites As Dictionary(Of String, String)
+            Get
+                Return If(BdcSecondaryFields, New Dictionary(Of String, String))
+            End Get
+        End Property
+
+        ''' <summary>The list's columns that show a business data field: its external field name and its own name.</summary>
+        Public Function GetBdcFieldDetailsCollection() As List(Of SPField)
+            Dim details As New List(Of SPField)
+            If ParentList IsNot Nothing Then
+                For Each field As SPField In ParentList.Fields
+                    If Not String.IsNullOrEmpty(field.BdcField) Then details.Add(field)
+                Next
+            End If
+            Return details
+        End Function
+
+        ''' <summary>The external field a business data column shows (BdcField).</summary>
+        Public ReadOnly Property BDCColumn As String
+            Get
+                Return BdcField
+            End Get
+        End Property
+
+        ''' <summary>The column's own name (DisplayName).</summary>
+        Public ReadOnly Property BDCFieldName As String
+            Get
+                Return DisplayName
+            End Get
+        End Property
+
+        Partial Public Class TaxonomyServiceConsumer
+
+            Partial Public Class TermDetails
+
+                ''' <summary>The term's label.</summary>
+                Public ReadOnly Property Term As String
+                    Get
+                        Return TermLabel
+                    End Get
+                End Property
+
+            End Class
+
+        End Class
+
+    End Class
+
+End Namespace
+
+Namespace Pelvera.SharePoint.Remoting.UI
+
+    Partial Public Structure Principal
+
+        ''' <summary>The picked principal's account, which the dialog stores as the value.</summary>
+        Public ReadOnly Property ActiveFieldValue As String
+            Get
+                Return AccountName
+            End Get
+        End Property
+
+        ''' <summary>The picked principal's display name.</summary>
+        Public ReadOnly Property ActiveFieldDisplay As String
+            Get
+                Return DisplayName
+            End Get
+        End Property
+
+    End Structure
+
+End Namespace

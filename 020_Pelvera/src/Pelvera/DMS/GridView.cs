@@ -24,6 +24,15 @@ namespace Pelvera.DMS
             LockWindowUpdate(grid.Handle);
         }
 
+        /// <summary>Adds a row from any thread: on the grid's own thread when called from another (the pickers' loaders).</summary>
+        public static void AddRow(DataGridView grid, DataGridViewRow row)
+        {
+            if (grid.InvokeRequired)
+                grid.Invoke(new Action(() => grid.Rows.Add(row)));
+            else
+                grid.Rows.Add(row);
+        }
+
         /// <summary>Sizes the grid's columns to their content once it is filled.</summary>
         public static void ResizeGridView(DataGridView grid)
         {

@@ -340,6 +340,8 @@ Namespace Pelvera.SharePoint.Remoting
         SharePoint2007 = 1
         SharePoint2010 = 2
         SharePoint2013 = 3
+        ' 022's metadata options dialog names the 2013 family (version 15) so.
+        Family15 = SharePoint2013
         ' The names 013's list exporter (and 018) compare a server's family with.
         Unknown = -1
         Foundation2010 = SharePoint2010

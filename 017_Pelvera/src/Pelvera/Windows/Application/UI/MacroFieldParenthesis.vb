@@ -8,6 +8,8 @@ Namespace Pelvera.Windows.Application.UI
         AngleParenthesis
         SquareBrackets
         FlowerBraces
+        ' 022's metadata options dialog names the braces style so.
+        Braces = FlowerBraces
         ' The styles that 039's task wizard pages ask for: a field in double braces or between exclamation marks.
         DoubleBrace
         Exclamation
@@ -52,6 +54,9 @@ Namespace Pelvera.Windows.Application.UI
         IsLongProcess = CreateNewThreadEverytime
         ' 039's item selection page (ItemsExportView): a new thread.
         BackgroundWorker = CreateNewThreadEverytime
+        ' 022's value pickers: CustomMetadataValuesDialog loads on the background thread, MutlilineMetadataValuesDialog on a new one.
+        UseBackgroundThread = BackgroundThread
+        IfApplicationIsClosed = CreateNewThreadEverytime
     End Enum
 
 End Namespace

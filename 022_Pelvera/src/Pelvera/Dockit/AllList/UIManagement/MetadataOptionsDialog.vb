@@ -36,7 +36,7 @@ Partial Public Class MetadataOptionsDialog
     Private _objectType As RemoteObjectType = Nothing
     Private _remoteObject As Object = Nothing
     Private _hasDocKITServices As Boolean = False
-    Private _destinationList As Pelvera.SharePoint.Remoting.ISharePointList
+    Private _destinationList As DocKitList
 
     Const USE_SPECIFIED_TIME = "Set this date"
     Const USE_UPDATE_TIME = "Set to current date at the time of update"
@@ -51,9 +51,9 @@ Partial Public Class MetadataOptionsDialog
     ''' Being Shared, this holds one value for all instances of the dialog, and each constructor
     ''' call or refresh replaces it for every open instance.
     ''' </summary>
-    Shared _destinationWeb As Pelvera.SharePoint.Remoting.ISharePointSite = Nothing
+    Shared _destinationWeb As DocKitWeb = Nothing
 
-    Public Sub New(ByVal web As Pelvera.SharePoint.Remoting.ISharePointSite, ByVal connectedList As Pelvera.SharePoint.Remoting.ISharePointList, ByVal settings As TaskSettings, ByVal navigator As Pelvera.Windows.Application.UI.INavigator, ByVal credentials As ICredentials)
+    Public Sub New(ByVal web As DocKitWeb, ByVal connectedList As DocKitList, ByVal settings As TaskSettings, ByVal navigator As Pelvera.Windows.Application.UI.INavigator, ByVal credentials As ICredentials)
         InitializeComponent()
         _destinationWeb = web
         _destinationList = connectedList
@@ -1627,14 +1627,14 @@ Partial Public Class MetadataOptionsDialog
                     ' _destinationList was set to Nothing above, so it stays Nothing unless the
                     ' resolved object is a list, and LoadFields then offers no fields.
                     If (_objectType = RemoteObjectType.List) Then
-                        _destinationList = DirectCast(_remoteObject, Pelvera.SharePoint.Remoting.ISharePointList)
+                        _destinationList = DirectCast(_remoteObject, DocKitList)
                     End If
 
                     ' On Family15 servers the services check is skipped, and the task context
                     ' keeps its earlier HasDocKITServices value.
                     If (Not _destinationWeb.ServerInfo.Family = SPVersionFamily.Family15) Then
 
-                        _hasDocKITServices = SPFeatureVerifier.VerifyDockitServicesExistence(_destinationWeb.RootWebAsAnonymous, _credentials, _destinationWeb.ServerInfo)
+                        _hasDocKITServices = SPFeatureVerifier.VerifyDockitServicesExistence(_destinationWeb.RootWebAsAnonymous, _requestManager, _destinationWeb.ServerInfo)
                         DirectCast(_navigator, ITaskContext).HasDocKITServices = _hasDocKITServices
                     End If
 

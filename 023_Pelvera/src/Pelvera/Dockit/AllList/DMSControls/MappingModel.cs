@@ -6,13 +6,20 @@ namespace Pelvera.DMS.Controls
     // and from: how each system column (name, dates, users, content type, comments, approval) gets
     // its value, and the plain column-to-column mappings.
     public enum MetadataNameOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties }
-    public enum MetadataSystemDateUpdateOptions { None, CurrentSystemDateTime, Specific, SpecificColumn, Function, CustomProperties }
-    public enum MetadataSystemUserUpdateOptions { None, CurrentContributor, Specific, SpecificColumn, Function, CustomProperties }
+    // UseDefault, UseUpdateTime, UseSpecified(Date|User): the names 022's metadata options dialog (MetadataOptionsDialog)
+    // gives these options; the approval statuses it stores as the status option are the last five members there.
+    public enum MetadataSystemDateUpdateOptions { None, CurrentSystemDateTime, Specific, SpecificColumn, Function, CustomProperties,
+        UseDefault = None, UseUpdateTime = CurrentSystemDateTime, UseSpecifiedDate = Specific }
+    public enum MetadataSystemUserUpdateOptions { None, CurrentContributor, Specific, SpecificColumn, Function, CustomProperties,
+        UseDefault = None, UseSpecifiedUser = Specific }
     // Same values as Pelvera.DocKIT.Controls.ContentTypeOptions, which the task's own metadata settings keep.
-    public enum MetadataContentTypeOptions { None = 0, Specific = 1, CustomProperties = 2, SpecificColumn = 3, Function = 4, Default = 5 }
+    public enum MetadataContentTypeOptions { None = 0, Specific = 1, CustomProperties = 2, SpecificColumn = 3, Function = 4, Default = 5,
+        UseDefault = Default, UseSpecified = Specific }
     public enum MetadataCheckInCommentOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties, IncludeMetadataCheckInComments }
-    public enum MetadataApproverCommentOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties }
-    public enum MetadataContentApprovalStatusOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties, DoNothing }
+    public enum MetadataApproverCommentOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties,
+        UseSpecified = Specific }
+    public enum MetadataContentApprovalStatusOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties, DoNothing,
+        UseDefault = Default, Approved = 7, Rejected = 8, Pending = 9, Draft = 10, Scheduled = 11 }
     public enum AlternatevlaueType { User, Profile }
 
     public class MetadataSettings

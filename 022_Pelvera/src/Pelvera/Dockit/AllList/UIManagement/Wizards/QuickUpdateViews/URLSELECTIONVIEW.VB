@@ -521,9 +521,9 @@ Public Class UrlSelectionView
             Try
                 If _objectType = 2 Or _objectType = 3 Then
                     If ActiveNavigator.ConnectedList IsNot Nothing Then
-                        metadataOptionsDialog = New MetadataOptionsDialog(ActiveNavigator.ConnectedList.Field, ActiveNavigator.ConnectedList, _taskSettings, Me.Navigator, (CType(Me.ParentForm, QuickUpdateTaskWizard)).Credential)
+                        metadataOptionsDialog = New MetadataOptionsDialog(ActiveNavigator.ConnectedList.ParentWeb, ActiveNavigator.ConnectedList, _taskSettings, Me.Navigator, (CType(Me.ParentForm, QuickUpdateTaskWizard)).Credential)
                     Else
-                        metadataOptionsDialog = New MetadataOptionsDialog(_destinationList.Field, _destinationList, _taskSettings, Me.Navigator, CType(Me.ParentForm, QuickUpdateTaskWizard).Credential)
+                        metadataOptionsDialog = New MetadataOptionsDialog(_destinationList.ParentWeb, _destinationList, _taskSettings, Me.Navigator, CType(Me.ParentForm, QuickUpdateTaskWizard).Credential)
                     End If
                 End If
             Catch exception As Exception

@@ -4,7 +4,6 @@ Imports Pelvera.Windows.Application.UI
 Imports Pelvera.Dockit.AllList.Updating.Model
 Imports Pelvera.Dockit.AllList.UIManagement.Dialogs
 Imports System.IO
-Imports Pelvera.XPlica.Exporting
 
 Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews
 Public Class MappingLoadOption
