@@ -46,7 +46,7 @@ Namespace AppHost
     ''' painting lock taken with a handle ends with IntPtr.Zero; ConfigureGrid locks the grid and fills it with its
     ''' columns, ResizeColumns keeps the filled widths and unlocks it.
     ''' </summary>
-    Public NotInheritable Class GridHelper
+    Partial Public NotInheritable Class GridHelper
 
         Private Sub New()
         End Sub
