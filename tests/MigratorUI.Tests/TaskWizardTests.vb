@@ -3,6 +3,9 @@ Imports System.Windows.Forms
 Imports Pelvera.XPlica.Exporting.Model
 Imports Pelvera.XPlica.UIManagement
 
+' The test classes set the program data root (an environment variable) each for itself: they run one after the other.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Job 1 of the migrator UI (039): the task wizard as the start opens it through the migrator's TaskWizardManager
 ' (LibraryTaskWizard with the manager as its WizardBaseObject). The program data root is a folder of this test's own.
 Public Class TaskWizardTests
