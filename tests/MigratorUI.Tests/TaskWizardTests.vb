@@ -48,6 +48,32 @@ Public Class TaskWizardTests
         Assert.Equal("http://target.test.local/sites/b", TaskSettings.CreateInstance("WizardJob1", "Default").DestinationSite.URL)
     End Sub
 
+    ' Job 2 (bulk task): a task type other than "Default"/"BatchTask" opens the bulk navigator, whose first page shows
+    ' the saved accounts of the task's sites.
+    <Fact>
+    Public Sub EditingABulkTaskShowsItsAccountsAndFinishSavesIt()
+        Dim saved As TaskSettings = TaskSettings.CreateInstance("WizardJob2", "Bulk")
+        saved.SourceSite.UseCurrentlyLoggedOnUser = False
+        saved.SourceSite.UserContextName = "TEST\source-admin"
+        Assert.True(saved.Save(True, True, False))
+        File.SetLastWriteTimeUtc(saved.TaskSettingsFile, New DateTime(2000, 1, 1))
+
+        Dim manager As New TaskWizardManager With {.TaskName = "WizardJob2", .TaskType = "Bulk", .IsNewTask = False}
+        Using wizard As New Wizards.LibraryTaskWizard()
+            wizard.WizardBaseObject = manager
+            wizard.Show()
+            Assert.IsType(Of Wizards.Navigators.BulkTaskNavigator)(wizard.Navigator)
+            Dim userNames As String() = wizard.Controls.Find("UserNameTextBox", True).Select(Function(box) box.Text).ToArray()
+            Assert.Contains("TEST\source-admin", userNames)
+
+            DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
+            Assert.Equal(DialogResult.OK, wizard.DialogResult)
+        End Using
+
+        Assert.True(File.GetLastWriteTimeUtc(saved.TaskSettingsFile) > New DateTime(2000, 1, 1))
+        Assert.Equal("TEST\source-admin", TaskSettings.CreateInstance("WizardJob2", "Bulk").SourceSite.UserContextName)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
