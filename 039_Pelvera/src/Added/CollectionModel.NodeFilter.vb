@@ -9,7 +9,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 
 Namespace CollectionModel
 
-    Public Class NodeFilter
+    Partial Public Class NodeFilter
         Inherits HttpRequestManager
 
         Public Sub New(ByVal credentials As ICredentials, ByVal requestParity As String, ByVal authenticationMode As SPAuthenticationMode, ByVal provider As StsProvider, ByVal parentWindow As Form)

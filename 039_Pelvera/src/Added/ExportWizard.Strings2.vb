@@ -1,7 +1,7 @@
 ' String table that the code reads and that no file holds: each member returns its own name (placeholder).
 
 Namespace ExportWizard
-    Friend NotInheritable Class Strings2
+    Friend Class Strings2
         Public Shared Function [AboutPageBanner]() As String
             Return NameOf([AboutPageBanner])
         End Function
