@@ -147,6 +147,16 @@ Namespace Pelvera.SharePoint.Remoting.Search
         None
         ' The search service 013's list exporter starts with.
         ManagedSearchService
+        ' The names 015's items editor gives the services (SharePoint 2013's FAST-based search, 2010's enterprise
+        ' search, the standard search of Windows/Foundation servers; its default is the enum's first).
+        SharepointServer2013Search = FASTSearch
+        SharepointServer2010Search = EnterpriseSearch
+        WindowsServer2008Search = StandardSearch
+        SharePointSearch = StandardSearch
+        SharePoint = StandardSearch
+        [Default] = FASTSearch
+        ' 027's SelectItemsDialog designer sets its destination tree so: the standard search service.
+        Search = StandardSearch
     End Enum
 
     Public Enum QueryType
@@ -190,6 +200,32 @@ Namespace Pelvera.SharePoint.Remoting.Search
         SiteManagement
         Surveys
         WebPages
+        ' The names 015's search rule page offers (result sources of the newer servers): those with a type above
+        ' under its name, the others values of their own.
+        Crawl = AllResults
+        Document = AllDocuments
+        Word = WordDocuments
+        Excel = ExcelDocuments
+        PowerPoint = PowerPointPresentation
+        Image = Pictures
+        ' 015's items editor names the contacts' results People.
+        People = Contacts
+        Grouped = 35
+        High
+        Sponsored
+        Top
+        Article
+        File
+        Visio
+        OneNote
+        Video
+        Text
+        Json
+        pdf
+        Data
+        xml
+        TIFF
+        Mypage
     End Enum
 
 End Namespace
@@ -231,16 +267,25 @@ Namespace Pelvera.SharePoint.Remoting.UI
     Public Enum ScopeLevel
         CurrentSiteAndSubSite = 0
         AllContentInIndex
+        ' 015's items editor names the whole index the tenant's.
+        Tenant = AllContentInIndex
     End Enum
 
     Public Enum SearchEnumerationLevel
         All = 0
         ItemsOnly
+        ' 015's items editor: the child sites are enumerated (All), or none of the structure (the current folder's items).
+        AllChildSites = All
+        None = ItemsOnly
+        CurrentFolder = ItemsOnly
     End Enum
 
     Public Enum PropertyComeFrom
         SharePointSystemFields = 0
         UserDefinedFields
+        ' 015's search rule page: a column of the task's metadata file, and a SharePoint property (a system field).
+        MetadataColumn
+        SharePointProperty = SharePointSystemFields
     End Enum
 
     Public Enum FieldComeFrom
