@@ -81,4 +81,28 @@ Public Class ExportWizardTests
         Assert.Equal(BulkExportVersionOption.BulkExportVersion.LastMajor, settings.BulkExportVersion.option)
     End Sub
 
+    ' Job 6: the export wizard's credentials page stores a typed account for the source site as a profile.
+    <Fact>
+    Public Sub CredentialsPageStoresTheSourceAccountAndSavesFormsSignIn()
+        Dim settings As New TaskSettings()
+        Dim profile As String = "t39-source-" & Guid.NewGuid().ToString("N")
+        Try
+            Using page As New ExportWizard.CredentialsPage("Credentials", settings)
+                page.Load()
+                Find(Of ComboBox)(page, ExportWizard.Strings2.fhc()).SelectedIndex = 1
+                Find(Of ComboBox)(page, ExportWizard.Strings2.fhf()).Text = profile
+                Find(Of TextBox)(page, ExportWizard.Strings2.grf()).Text = "secret"
+                page.Save()
+            End Using
+
+            Assert.Equal(Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.FormsAuthentication, settings.SourceSite.AuthenticationMode)
+            Assert.Equal(profile, settings.SourceSite.UserContextName)
+            Assert.True(settings.SourceSite.SaveCredential)
+            Assert.False(settings.SourceSite.UseCurrentlyLoggedOnUser)
+            Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
 End Class

@@ -117,3 +117,13 @@ Namespace usynL
     End Interface
 
 End Namespace
+
+Namespace usynL
+
+    ''' <summary>The button flags under the name the export template wizard's template settings page implements them by, with its check.</summary>
+    Public Interface IWizardViewBase
+        Inherits IWizardViewTransition
+        Function Validate() As Boolean
+    End Interface
+
+End Namespace

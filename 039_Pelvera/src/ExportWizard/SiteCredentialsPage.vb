@@ -105,12 +105,12 @@ Friend Class SiteCredentialsPage
             'Save the Source Site credential info
             usernameOld = SourceUserComboBox.Text.Trim
             passwordOld = SourcePasswordBox.Text
-            currentSettings.SourceSite.UserContextType = SiteCredentialType.jQHdG
+            currentSettings.SourceSite.UserContextType = SiteCredentialType.UseStoredProfile
             currentSettings.SourceSite.UserContextName = SourceUserComboBox.Text.Trim
             currentSettings.SourceSite.SaveCredential = True
-            currentSettings.SourceSite.JTTHxZ = False
+            currentSettings.SourceSite.HasSharedCredentials = False
             currentSettings.SourceSite.UseCurrentlyLoggedOnUser = False
-            currentSettings.SourceSite.Provider = StsProvider.B4QIu
+            currentSettings.SourceSite.Provider = StsProvider.SharePoint
 
             ' A name already in the store has its password updated. Any other name is added with
             ' whatever password was typed, including an empty one.
@@ -128,12 +128,12 @@ Friend Class SiteCredentialsPage
             'Save the Destination Site credential info
             usernameOld = DestinationUserComboBox.Text.Trim
             passwordOld = DestinationPasswordBox.Text
-            currentSettings.DestinationSite.UserContextType = SiteCredentialType.jQHdG
+            currentSettings.DestinationSite.UserContextType = SiteCredentialType.UseStoredProfile
             currentSettings.DestinationSite.UserContextName = DestinationUserComboBox.Text.Trim
             currentSettings.DestinationSite.SaveCredential = True
             currentSettings.DestinationSite.UseCurrentlyLoggedOnUser = False
-            currentSettings.DestinationSite.JTTHxZ = False
-            currentSettings.DestinationSite.Provider = StsProvider.B4QIu
+            currentSettings.DestinationSite.HasSharedCredentials = False
+            currentSettings.DestinationSite.Provider = StsProvider.SharePoint
 
             If AppHost.CredentialStore.__n64860a891997523dc3945f89(usernameOld) Then
                 If (String.Compare(Strings2.duv(), passwordOld, StringComparison.InvariantCultureIgnoreCase) <> 0) Then
