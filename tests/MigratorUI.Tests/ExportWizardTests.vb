@@ -105,4 +105,27 @@ Public Class ExportWizardTests
         End Try
     End Sub
 
+    ' Job 6: the export template wizard's credential step stores a named account for the destination site.
+    <Fact>
+    Public Sub CredentialManagerStepStoresTheDestinationAccount()
+        Dim settings As New TaskSettings()
+        Dim profile As String = "t39-destination-" & Guid.NewGuid().ToString("N")
+        Try
+            Using page As New ExportTemplateWizard.CredentialManagerStepV2("CredentialManager", settings)
+                page.Load()
+                Find(Of RadioButton)(page, ExportTemplateWizard.ReportStrings.gcs()).Checked = True
+                Find(Of ComboBox)(page, ExportTemplateWizard.ReportStrings.ewu()).Text = profile
+                Find(Of TextBox)(page, ExportTemplateWizard.ReportStrings.gco()).Text = "secret"
+                page.Save()
+            End Using
+
+            Assert.Equal(Pelvera.SharePoint.Remoting.RequestManagement.StsProvider.Sts0, settings.DestinationSite.Provider)
+            Assert.Equal(profile, settings.DestinationSite.UserContextName)
+            Assert.True(settings.DestinationSite.SaveCredential)
+            Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
 End Class

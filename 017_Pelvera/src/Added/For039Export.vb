@@ -4,13 +4,11 @@ Namespace WizardFramework
 
 ''' <summary>
 ''' The page helpers under the names that part 039's export wizard pages (App\Export\Ui) call on their base: the
-''' banner title and description, the title and product name as a message caption, the footer text their designers
-''' set, the navigation buttons refreshed, and the error shown beside a control cleared when the user changes an
-''' entry (ResetState, RemoveCredentialWithoutPrompt).
+''' banner title and description, the title and product name as a message caption, the navigation buttons refreshed,
+''' and the error shown beside a control cleared when the user changes an entry (ResetState,
+''' RemoveCredentialWithoutPrompt).
 ''' </summary>
 Partial Public Class WizardPageBase
-
-    Public Property Footer() As String
 
     Public Sub SetPageTitle(ByVal title As String)
         Me.Title = title
@@ -163,10 +161,19 @@ End Namespace
 
 Namespace usynL
 
-''' <summary>The page's key as the export template wizard's source site page's designer sets it.</summary>
+''' <summary>
+''' The page's key and footer text as the export wizards' designers set them, and the navigator told that the page's
+''' settings changed (NotifySettingsChanged, the credential manager step).
+''' </summary>
 Partial Public Class WizardPageBase
 
     Public Property Key() As String
+
+    Public Property Footer() As String
+
+    Protected Sub NotifySettingsChanged()
+        NotifyStateChanged()
+    End Sub
 
 End Class
 

@@ -87,7 +87,7 @@ End Namespace
 
 Namespace Contracts
 
-    Public NotInheritable Class CredentialStore
+    Partial Public NotInheritable Class CredentialStore
 
         Private Sub New()
         End Sub
@@ -126,7 +126,7 @@ Namespace Contracts
 
     End Class
 
-    Public NotInheritable Class CredentialHelper
+    Partial Public NotInheritable Class CredentialHelper
 
         Private Sub New()
         End Sub
@@ -162,6 +162,41 @@ Namespace Logging
 
         Public Shared Function GetInstance() As Pelvera.Windows.Application.Logging.IErrorLogWriter
             Return Instance
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace Contracts
+
+    ''' <summary>
+    ''' The credential manager step's window handle on entering and leaving Load (the window update lock, as the other
+    ''' pages take it), and the folder in front of its help topics (the program's folder).
+    ''' </summary>
+    Public NotInheritable Class ComInterop
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Function TrustCurrentApplication(ByVal handle As IntPtr) As Boolean
+            Return usynL.NativeMethods.LockWindowUpdate(handle)
+        End Function
+
+    End Class
+
+    Partial Public NotInheritable Class CredentialHelper
+
+        Public Shared Function GetConfigFolderPath() As String
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Function
+
+    End Class
+
+    Partial Public NotInheritable Class CredentialStore
+
+        Public Shared Function IsStored(ByVal profileName As String) As Boolean
+            Return ProfileManagerBase.IsProfileExists(profileName)
         End Function
 
     End Class
