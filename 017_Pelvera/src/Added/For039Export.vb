@@ -175,6 +175,24 @@ Partial Public Class WizardPageBase
         NotifyStateChanged()
     End Sub
 
+    ''' <summary>The description's resource id as the lookup settings page's designer sets it.</summary>
+    Public Property DescriptionID() As String
+
+    ''' <summary>The caption of the page's messages: the product's name.</summary>
+    Protected Function GetMessageCaption() As String
+        Return Pelvera.Windows.Application.Usage.Product.ShortName
+    End Function
+
+    ''' <summary>The navigation buttons follow the page's state again.</summary>
+    Protected Sub UpdateNavigationState()
+        RefreshButtons()
+    End Sub
+
+    ''' <summary>True while the page is the navigator's current view.</summary>
+    Protected Function IsActiveView() As Boolean
+        Return Navigator IsNot Nothing AndAlso Navigator.GetActiveView() Is Me
+    End Function
+
 End Class
 
 End Namespace

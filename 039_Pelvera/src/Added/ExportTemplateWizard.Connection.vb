@@ -1,7 +1,7 @@
 ' What the export template wizard's site pages (ExportTemplateWizard\SourceSitePage, DestinationSitePage) call and no
 ' file holds, written from those pages:
 ' - ActivityLogReports.CopyNavigator: the navigator as the pages hand it the connected webs and the companion services
-'   flags (the wizard that implements it is in no file);
+'   flags and read the task's settings from it (the wizard that implements it is in no file);
 ' - IActiveCheckService: the SSO companion's site activity service (ActivityLogExport.ISiteActivityService, over the
 '   named pipe of ServiceEndpoints.ActiveCheckServiceUrl – the address DestinationSitePage spells out);
 ' - RequestContextFactory: the request parity the connection is opened with (RequestParityProvider);
@@ -23,6 +23,7 @@ Namespace ActivityLogReports
         Property DestinationWeb() As SPWeb
         Property HasXPlicaServices() As Boolean
         Property HasSourceXPlicaServices() As Boolean
+        Property TaskSettings() As Pelvera.XPlica.Exporting.Model.TaskSettings
     End Interface
 
     <ServiceContract()>
@@ -198,6 +199,95 @@ Namespace Contracts
         Public Shared Function IsStored(ByVal profileName As String) As Boolean
             Return ProfileManagerBase.IsProfileExists(profileName)
         End Function
+
+    End Class
+
+End Namespace
+
+Namespace Contracts
+
+    ''' <summary>The lookup settings page's owner window on entering and leaving its work (the window update lock).</summary>
+    Partial Public NotInheritable Class ComInterop
+
+        Public Shared Function SetOwnerWindow(ByVal handle As IntPtr) As Boolean
+            Return usynL.NativeMethods.LockWindowUpdate(handle)
+        End Function
+
+    End Class
+
+    Partial Public NotInheritable Class CredentialHelper
+
+        Public Shared Function GetStartupDirectory() As String
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace CollectRequests
+
+    ''' <summary>
+    ''' The preview of the task's lookup file that the lookup settings page opens (RecordCount, LookupSettings): the data
+    ''' file viewer over the lookup settings' rows.
+    ''' </summary>
+    Public Class LookupDialog
+        Inherits Pelvera.XPlica.UIManagement.Dialogs.DataFileViewerDialog
+
+        Public Property RecordCount() As Long
+            Get
+                Return CLng(RowCount)
+            End Get
+            Set(ByVal value As Long)
+                RowCount = value
+            End Set
+        End Property
+
+        Public Property LookupSettings() As Pelvera.XPlica.Exporting.Model.LookupDataFile
+            Get
+                Return TryCast(DataFilePageReader, Pelvera.XPlica.Exporting.Model.LookupDataFile)
+            End Get
+            Set(ByVal value As Pelvera.XPlica.Exporting.Model.LookupDataFile)
+                DataFilePageReader = value
+            End Set
+        End Property
+
+    End Class
+
+End Namespace
+
+Namespace ExportTemplateWizard
+
+    ''' <summary>
+    ''' The lookup settings page's model calls under their names: the lookup file's sheet is read and its rows counted
+    ''' (LookupDataFile.IsValidMetadataTable); a task that has no name yet has no id (TaskSettings.TaskName).
+    ''' </summary>
+    Friend Module LookupSettingsModelNames
+
+        <System.Runtime.CompilerServices.Extension()>
+        Friend Function LoadContent(ByVal lookup As Pelvera.XPlica.Exporting.Model.LookupDataFile, ByVal fileName As String, ByVal sheetName As String, ByRef recordCount As Long) As Boolean
+            Return lookup.IsValidMetadataTable(fileName, sheetName, recordCount)
+        End Function
+
+        <System.Runtime.CompilerServices.Extension()>
+        Friend Function GetTaskId(ByVal settings As Pelvera.XPlica.Exporting.Model.TaskSettings) As String
+            Return settings.TaskName
+        End Function
+
+    End Module
+
+End Namespace
+
+Namespace f
+
+    Public NotInheritable Class FileSaver
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Sub SaveStream(ByVal fileName As String, ByVal stream As System.IO.Stream)
+            Pelvera.XPlica.UIManagement.TaskWizardManager.ShowFileStream(fileName, stream)
+        End Sub
 
     End Class
 

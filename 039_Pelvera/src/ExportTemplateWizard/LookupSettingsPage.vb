@@ -288,7 +288,7 @@ Partial Public Class LookupSettingsPage
             ' the list stays fully checked. Otherwise everything is cleared and only the saved
             ' names still present in the sheet are checked again.
             Select Case currentTaskSettings.Lookup.MetadataOption
-                Case Pelvera.XPlica.Exporting.Model.MetadataOptions.All
+                Case Pelvera.XPlica.Exporting.Model.MetadataOptions.ImportAll
                 Case Else
                     Me.CheckAllColumns(False)
                     Dim columnName As String
@@ -359,10 +359,10 @@ Partial Public Class LookupSettingsPage
             If (Me.ColumnsCheckedList.Items.Count = Me.ColumnsCheckedList.CheckedItems.Count) OrElse _
                (Me.SelectAllCheckBox.Checked) Then
                 Me.currentTaskSettings.Lookup.Columns.Clear()
-                Me.currentTaskSettings.Lookup.MetadataOption = Pelvera.XPlica.Exporting.Model.MetadataOptions.All
+                Me.currentTaskSettings.Lookup.MetadataOption = Pelvera.XPlica.Exporting.Model.MetadataOptions.ImportAll
             Else
                 Me.currentTaskSettings.Lookup.Columns.Clear()
-                Me.currentTaskSettings.Lookup.MetadataOption = Pelvera.XPlica.Exporting.Model.MetadataOptions.SelectedColumns
+                Me.currentTaskSettings.Lookup.MetadataOption = Pelvera.XPlica.Exporting.Model.MetadataOptions.ImportSelected
 
                 Dim columnName As String
                 For Each columnName In Me.ColumnsCheckedList.CheckedItems
@@ -391,7 +391,7 @@ Partial Public Class LookupSettingsPage
     Private Sub LoadSheetNames()
         SheetComboBox.Items.Clear()
         Try
-            SheetComboBox.Items.AddRange(Contracts.ConnectionStringBuilder.GetSheetNames(FilePathTextBox.Text).ToArray)
+            SheetComboBox.Items.AddRange(Pelvera.XPlica.FileInfoFetcher.GetSheetNames(FilePathTextBox.Text).ToArray)
         Catch ex As Exception
             MessageBox.Show(FilePathTextBox, ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
