@@ -1,6 +1,6 @@
 ' The list exporter's site page (App.Export.Forms.SiteConnectionPage) connects through these, written from that page:
-' the site connector CredentialResolver (credential, time-out, authentication mode, provider, owner window) makes the
-' connected web (SiteWebContext, the navigators' SourceSiteContext) over 032's HttpRequestManager; the page runs the
+' the site connector CredentialResolver (credential, time-out, authentication mode, provider, owner window) connects
+' to the web (SiteWebContext, the navigators' SourceSiteContext: 032's SPWeb) over 032's HttpRequestManager; the page runs the
 ' check behind the status dialog (StatusUpdater: 017's status dialog controller under the names the page calls).
 Imports System.Net
 Imports System.Windows.Forms
@@ -14,6 +14,8 @@ Namespace usynL
         Inherits ProcessStatusReporter
 
         Public Event ProcessStopAction(ByVal sender As Object, ByVal e As ActionEventArgs)
+        ''' <summary>The same work under the source site page's name, with its key and argument (027's usynL.ProgressEventArgs).</summary>
+        Public Event DoWork(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
@@ -22,6 +24,21 @@ Namespace usynL
         ''' <summary>Shows the status dialog over the owner and raises ProcessStopAction on its worker.</summary>
         Public Sub StartProcess(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
             Run(owner, key, argument)
+        End Sub
+
+        Public Sub RunProcess(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        ''' <summary>Disables the status dialog's controls while the work runs (True) and enables them again (False).</summary>
+        Public Sub DisabledControls(ByVal disabled As Boolean)
+            Dim statusForm As Form = Dialog
+            If statusForm Is Nothing OrElse statusForm.IsDisposed Then Return
+            If statusForm.InvokeRequired Then
+                statusForm.BeginInvoke(New Action(Sub() statusForm.Enabled = Not disabled))
+            Else
+                statusForm.Enabled = Not disabled
+            End If
         End Sub
 
         Public Sub SetMarqueeProgress(ByVal marquee As Boolean)
@@ -38,46 +55,12 @@ Namespace usynL
 
         Private Sub OnStatusProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
             RaiseEvent ProcessStopAction(sender, New ActionEventArgs(e.Key))
+            RaiseEvent DoWork(sender, New ProgressEventArgs(e.Key, e.Argument))
         End Sub
 
     End Class
 
 End Namespace
-
-''' <summary>The connected source web: its address and the request manager that reaches it.</summary>
-Public Class SiteWebContext
-    Implements IDisposable
-
-    Private ReadOnly webUrl As String
-    Private manager As HttpRequestManager
-
-    Public Sub New(ByVal url As String, ByVal requestManager As HttpRequestManager)
-        webUrl = url
-        manager = requestManager
-    End Sub
-
-    Public Function GetURL() As String
-        Return webUrl
-    End Function
-
-    Public ReadOnly Property RequestManager As HttpRequestManager
-        Get
-            Return manager
-        End Get
-    End Property
-
-    ''' <summary>The object that answers the web's server version (BuildVersion): its request manager.</summary>
-    Public ReadOnly Property ManagementObject As HttpRequestManager
-        Get
-            Return manager
-        End Get
-    End Property
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        manager = Nothing
-    End Sub
-
-End Class
 
 ''' <summary>Connects to a SharePoint web with a credential, authentication mode and provider.</summary>
 Public Class CredentialResolver
@@ -97,13 +80,14 @@ Public Class CredentialResolver
     End Sub
 
     ''' <summary>
-    ''' The web at the address, reached through a new request manager (whose construction checks the request parity:
-    ''' the 015 files name no parity value, so the empty one goes in and a refusal reaches the page as its error).
+    ''' The web at the address (032 SPWeb, what HttpRequestManager.Connect returns), reached through a new request
+    ''' manager (whose construction checks the request parity: the 015 files name no parity value, so the empty one
+    ''' goes in and a refusal reaches the page as its error).
     ''' </summary>
     Public Function CreateSharePointWeb(ByVal url As String, ByVal requestParity As String, ByVal updater As usynL.StatusUpdater) As SiteWebContext
-        updater.SetMessage(url)
+        If updater IsNot Nothing Then updater.SetMessage(url)
         Dim manager As New HttpRequestManager(credential, requestParity, authenticationMode, provider, owner)
-        Return New SiteWebContext(url, manager)
+        Return manager.Connect(url)
     End Function
 
 End Class
@@ -185,6 +169,40 @@ Namespace AppEnvironment
             Return GetProfiles(sortAsListed)
         End Function
 
+        ' The single sign-on credentials page's names (MetadataExportPages/SingleSignOnCredentialsPage, ProfileStore).
+        Public Shared Function CredentialExists(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function AddCredential(ByVal profileName As String, ByVal password As String) As Boolean
+            Return AddProfile(profileName, password)
+        End Function
+
+        Public Shared Function AddCredentialPassword(ByVal profileName As String, ByVal password As String) As Boolean
+            Return UpdateProfile(profileName, password)
+        End Function
+
+        Public Shared Function GetCredential(ByVal profileName As String) As NetworkCredential
+            Return TryCast(GetNetworkCredential(profileName), NetworkCredential)
+        End Function
+
+        Public Shared Function GetCredentialUserNames(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
+        ' The source site page's names (MetadataExportPages/SourceSitePage).
+        Public Shared Function Exists(ByVal profileName As String) As Boolean
+            Return IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function UpdatePassword(ByVal profileName As String, ByVal password As String) As Boolean
+            Return UpdateProfile(profileName, password)
+        End Function
+
+        Public Shared Function GetProfileArray(ByVal sortAsListed As Boolean) As String()
+            Return GetProfiles(sortAsListed)
+        End Function
+
         ' The schedule page's names (ProfileExists, ReadProfileList, the default profile).
         Public Shared Function ProfileExists(ByVal profileName As String) As Boolean
             Return IsProfileExists(profileName)
@@ -240,6 +258,13 @@ Namespace ActivityReports
         Public Shared Function GetTimeout() As Integer
             Return 100000
         End Function
+
+        ''' <summary>The program's name, which the export-items page hands to its site connector (as the items editor does).</summary>
+        Public Shared ReadOnly Property ApplicationName As String
+            Get
+                Return AppConfiguration.GetApplicationName()
+            End Get
+        End Property
 
     End Class
 

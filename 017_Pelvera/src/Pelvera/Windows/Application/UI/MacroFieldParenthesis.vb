@@ -13,6 +13,10 @@ Namespace Pelvera.Windows.Application.UI
         Exclamation
         ' 015's folder page: no style of its own, the field delimiters it gives stand (MacroBuilderDialog.AddHyphenBeforeMacroValue).
         None
+        ' 015's file options page names the curly style Curly.
+        Curly = FlowerBraces
+        ' and its version options page CurlyBraces.
+        CurlyBraces = FlowerBraces
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
@@ -52,6 +56,8 @@ Namespace Pelvera.Windows.Application.UI
         IsLongProcess = CreateNewThreadEverytime
         ' 039's item selection page (ItemsExportView): a new thread.
         BackgroundWorker = CreateNewThreadEverytime
+        ' 027's SelectItemsDialog runs its listings on one (a new thread).
+        SingleThread = SingleThreadUsage
     End Enum
 
 End Namespace
