@@ -128,4 +128,25 @@ Public Class ExportWizardTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PermissionsPageSavesTheCustomizedPermissionChoices()
+        Dim settings As New TaskSettings()
+        Using page As New ExportWizard.PermissionsPage("Permissions", settings, True)
+            page.Load()
+            Find(Of RadioButton)(page, "rdoCustomPermissions").Checked = True
+            Find(Of CheckBox)(page, "chkAddMembership").Checked = True
+            Find(Of RadioButton)(page, "rdoSkip").Checked = True
+            Find(Of CheckBox)(page, "chkMigrateGlobalGroup").Checked = False
+            Find(Of RadioButton)(page, "rdoBreakInheritThenAssignPermissions").Checked = True
+            page.Save()
+        End Using
+
+        Dim permissions As SPPermissionSettings = settings.PermissionSettings
+        Assert.Equal(SPPermissionSettings.PermissionOption.Migrate, permissions.option)
+        Assert.Equal(SPPermissionSettings.PermissionOption.Migrate, permissions.migrateRoles)
+        Assert.Equal(SPPermissionSettings.updateObjectsOption.Update, permissions.migrateRolesIfAvailable)
+        Assert.Equal(SPPermissionSettings.PermissionOption.DoNotMigrate, permissions.migrateUserAndUserGroups)
+        Assert.Equal(SPPermissionSettings.ListInheritanceOption.BreakInheritance, permissions.migratePermissionsRegardLessOfInheritance)
+    End Sub
+
 End Class

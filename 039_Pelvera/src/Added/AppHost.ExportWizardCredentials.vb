@@ -57,3 +57,16 @@ Namespace ExportWizard
     End Class
 
 End Namespace
+
+Namespace AppHost
+
+    ''' <summary>The window update lock released with IntPtr.Zero at the end of the permissions page's Load.</summary>
+    Partial Public NotInheritable Class GridHelper
+
+        Public Shared Sub Release(ByVal handle As IntPtr)
+            LockWindowUpdate(handle)
+        End Sub
+
+    End Class
+
+End Namespace

@@ -60,7 +60,7 @@ Friend Partial Class PermissionsPage
     ''' </summary>
     Public Overrides Sub Load()
         Try
-            If settings.PermissionSettings.option = SPPermissionSettings.PermissionOption.Include Then
+            If settings.PermissionSettings.option = SPPermissionSettings.PermissionOption.Migrate Then
                 MigratePermissionsRadio.Checked = True
             Else
                 NoPermissionsRadio.Checked = True
@@ -68,7 +68,7 @@ Friend Partial Class PermissionsPage
             ' The panel's Enabled state is set directly because CheckedChanged does not fire when
             ' the box already holds the value. On Exclude, the radios keep their designer
             ' defaults.
-            If settings.PermissionSettings.migrateRoles = SPPermissionSettings.PermissionOption.Exclude Then
+            If settings.PermissionSettings.migrateRoles = SPPermissionSettings.PermissionOption.DoNotMigrate Then
                 RolesCheckBox.Checked = False
                 RolesPanel.Enabled = False
             Else
@@ -77,24 +77,24 @@ Friend Partial Class PermissionsPage
                 ' Skip maps to RolesUpdateRadio, Merge to RolesReplaceRadio, and any other value
                 ' to RolesSkipRadio. Save uses the same mapping in reverse, so the two must change
                 ' together.
-                If settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Skip Then
+                If settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Ignore Then
                     RolesUpdateRadio.Checked = True
-                ElseIf settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Merge Then
+                ElseIf settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Update Then
                     RolesReplaceRadio.Checked = True
                 Else
                     RolesSkipRadio.Checked = True
                 End If
             End If
-            If settings.PermissionSettings.migrateUserAndUserGroups = SPPermissionSettings.PermissionOption.Exclude Then
+            If settings.PermissionSettings.migrateUserAndUserGroups = SPPermissionSettings.PermissionOption.DoNotMigrate Then
                 UsersCheckBox.Checked = False
                 UsersPanel.Enabled = False
             Else
                 UsersCheckBox.Checked = True
                 UsersPanel.Enabled = True
                 ' Same radio mapping as for roles, kept in step with Save.
-                If settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Skip Then
+                If settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Ignore Then
                     UsersUpdateRadio.Checked = True
-                ElseIf settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Merge Then
+                ElseIf settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Update Then
                     UsersReplaceRadio.Checked = True
                 Else
                     UsersSkipRadio.Checked = True
@@ -103,9 +103,9 @@ Friend Partial Class PermissionsPage
 
             ' Merge maps to InheritanceIgnoreRadio, All to InheritanceBreakRadio, and anything
             ' else to InheritanceDefaultRadio. Save writes Exclude for the default radio.
-            If settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.Merge Then
+            If settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.BreakInheritance Then
                 InheritanceIgnoreRadio.Checked = True
-            ElseIf settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.All Then
+            ElseIf settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.Inherit Then
                 InheritanceBreakRadio.Checked = True
             Else
                 InheritanceDefaultRadio.Checked = True
@@ -126,48 +126,48 @@ Friend Partial Class PermissionsPage
         Try
             If MigratePermissionsRadio.Checked Then
 
-                settings.PermissionSettings.option = SPPermissionSettings.PermissionOption.Include
+                settings.PermissionSettings.option = SPPermissionSettings.PermissionOption.Migrate
                 If RolesCheckBox.Checked = False Then
-                    settings.PermissionSettings.migrateRoles = SPPermissionSettings.PermissionOption.Exclude
+                    settings.PermissionSettings.migrateRoles = SPPermissionSettings.PermissionOption.DoNotMigrate
                 Else
-                    settings.PermissionSettings.migrateRoles = SPPermissionSettings.PermissionOption.Include
+                    settings.PermissionSettings.migrateRoles = SPPermissionSettings.PermissionOption.Migrate
                 End If
                 If RolesUpdateRadio.Checked Then
-                    settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Skip
+                    settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Ignore
                 ElseIf RolesReplaceRadio.Checked Then
-                    settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Merge
+                    settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Update
                 Else
-                    settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Replace
+                    settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Overwrite
                 End If
                 If UsersCheckBox.Checked = False Then
-                    settings.PermissionSettings.migrateUserAndUserGroups = SPPermissionSettings.PermissionOption.Exclude
+                    settings.PermissionSettings.migrateUserAndUserGroups = SPPermissionSettings.PermissionOption.DoNotMigrate
                 Else
-                    settings.PermissionSettings.migrateUserAndUserGroups = SPPermissionSettings.PermissionOption.Include
+                    settings.PermissionSettings.migrateUserAndUserGroups = SPPermissionSettings.PermissionOption.Migrate
                 End If
                 If UsersUpdateRadio.Checked Then
-                    settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Skip
+                    settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Ignore
                 ElseIf UsersReplaceRadio.Checked Then
-                    settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Merge
+                    settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Update
                 Else
-                    settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Replace
+                    settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Overwrite
                 End If
 
                 If InheritanceIgnoreRadio.Checked Then
-                    settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.Merge
+                    settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.BreakInheritance
                 ElseIf InheritanceDefaultRadio.Checked Then
-                    settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.Exclude
+                    settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.MaintainAsInSource
                 Else
-                    settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.All
+                    settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.Inherit
                 End If
             Else
                 ' Without custom permissions, every field is reset to Exclude or Skip so that
                 ' earlier custom choices are not kept.
-                settings.PermissionSettings.option = SPPermissionSettings.PermissionOption.Exclude
-                settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.Exclude
-                settings.PermissionSettings.migrateRoles = SPPermissionSettings.PermissionOption.Exclude
-                settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Skip
-                settings.PermissionSettings.migrateUserAndUserGroups = SPPermissionSettings.PermissionOption.Exclude
-                settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Skip
+                settings.PermissionSettings.option = SPPermissionSettings.PermissionOption.DoNotMigrate
+                settings.PermissionSettings.migratePermissionsRegardLessOfInheritance = SPPermissionSettings.ListInheritanceOption.MaintainAsInSource
+                settings.PermissionSettings.migrateRoles = SPPermissionSettings.PermissionOption.DoNotMigrate
+                settings.PermissionSettings.migrateRolesIfAvailable = SPPermissionSettings.updateObjectsOption.Ignore
+                settings.PermissionSettings.migrateUserAndUserGroups = SPPermissionSettings.PermissionOption.DoNotMigrate
+                settings.PermissionSettings.migrateUserAndUserGroupsIfAvailable = SPPermissionSettings.updateObjectsOption.Ignore
             End If
 
         Catch ex As Exception
