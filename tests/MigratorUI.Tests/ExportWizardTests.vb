@@ -5,6 +5,12 @@ Imports Pelvera.XPlica.Exporting.Model
 ' the task's settings and saves the user's choice back into them, as the wizard does when it leaves the page.
 Public Class ExportWizardTests
 
+    ' The pages log a failure through the application's error log writer, which the program's start creates.
+    Public Sub New()
+        Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
+        writer.ErrorLogPath = IO.Path.GetTempPath()
+    End Sub
+
     Private Shared Function Find(Of TControl As Control)(ByVal owner As Control, ByVal name As String) As TControl
         Return DirectCast(owner.Controls.Find(name, True)(0), TControl)
     End Function
@@ -147,6 +153,32 @@ Public Class ExportWizardTests
         Assert.Equal(SPPermissionSettings.updateObjectsOption.Update, permissions.migrateRolesIfAvailable)
         Assert.Equal(SPPermissionSettings.PermissionOption.DoNotMigrate, permissions.migrateUserAndUserGroups)
         Assert.Equal(SPPermissionSettings.ListInheritanceOption.BreakInheritance, permissions.migratePermissionsRegardLessOfInheritance)
+    End Sub
+
+    ' Job 6: the export pages' credential step stores a typed account for the source site as a profile.
+    <Fact>
+    Public Sub SiteCredentialsPageSavesAStoredProfileForTheSourceAndTheCurrentUserForTheDestination()
+        Dim settings As New TaskSettings()
+        settings.SourceSite.UserContextType = SiteCredentialType.UseCurrentContext
+        settings.DestinationSite.UserContextType = SiteCredentialType.UseCurrentContext
+        Dim profile As String = "t39-export-" & Guid.NewGuid().ToString("N")
+        Try
+            Using page As New App.Export.Ui.SiteCredentialsPage("SiteCredentials", settings)
+                page.Load()
+                Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.byf).Checked = True
+                Find(Of ComboBox)(page, App.Export.Ui.ResourceStrings.bye).Text = profile
+                Find(Of TextBox)(page, App.Export.Ui.ResourceStrings.bxz).Text = "secret"
+                Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.bxt).Checked = True
+                page.Save()
+            End Using
+
+            Assert.Equal(SiteCredentialType.UseStoredProfile, settings.SourceSite.UserContextType)
+            Assert.Equal(profile, settings.SourceSite.UserContextName)
+            Assert.Equal(SiteCredentialType.UseCurrentContext, settings.DestinationSite.UserContextType)
+            Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
     End Sub
 
 End Class
