@@ -181,4 +181,21 @@ Public Class ExportWizardTests
         End Try
     End Sub
 
+    ' Job 5: the migration rules page turns the item level's conditions on and keeps the task's item rules.
+    <Fact>
+    Public Sub MigrationRulesPageAppliesTheItemRulesWhenTheConditionalOptionIsChosen()
+        Dim settings As New TaskSettings()
+        settings.TaskName = "RulesTask"
+        settings.ItemMetadataRules.Add(New MigrationRules("Title equals A", "Title|Eq|A"))
+        Using page As New ExportWizard.MigrationRulesPage("MigrationRules", settings)
+            page.Load()
+            Assert.False(settings.ItemRuleSettings.ApplyMigrationCondition)
+            Find(Of RadioButton)(page, ExportWizard.Strings2.ggd).Checked = True
+            page.Save()
+        End Using
+
+        Assert.True(settings.ItemRuleSettings.ApplyMigrationCondition)
+        Assert.Equal("Title equals A", Assert.Single(settings.ItemMetadataRules).DisplayRule)
+    End Sub
+
 End Class

@@ -13,11 +13,11 @@ Public Partial Class MigrationRulesPage
     ''' dialogs; this page keeps no separate copy.
     ''' </summary>
     Private _migrationTaskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
-    Private _webRuleSettings As Pelvera.XPlica.Exporting.Model.RuleSettings
-    Private _listRuleSettings As Pelvera.XPlica.Exporting.Model.RuleSettings
-    Private _folderRuleSettings As Pelvera.XPlica.Exporting.Model.RuleSettings
+    Private _webRuleSettings As Pelvera.XPlica.Exporting.Model.WebRuleSettings
+    Private _listRuleSettings As Pelvera.XPlica.Exporting.Model.ListRuleSettings
+    Private _folderRuleSettings As Pelvera.XPlica.Exporting.Model.FolderRuleSettings
 
-    Private _itemRuleSettings As Pelvera.XPlica.Exporting.Model.RuleSettings
+    Private _itemRuleSettings As Pelvera.XPlica.Exporting.Model.ItemRuleSettings
 
     Private m_webMetadataRules As List(Of Pelvera.XPlica.Exporting.Model.MigrationRules)
     Private m_listMetadataRules As List(Of Pelvera.XPlica.Exporting.Model.MigrationRules)
