@@ -18,15 +18,27 @@ Public Class FormView
 
     ''' <summary>
     ''' Runs the page's Validate again after another page changed the shared settings. With
-    ''' showErrors False the error marks that Validate sets are cleared again.
+    ''' showErrors False its messages are not shown and the error marks that Validate sets are cleared again.
     ''' </summary>
     Public Function ValidateView(ByVal showErrors As Boolean) As Boolean
-        Dim valid As Boolean = Validate()
+        Dim wasQuiet As Boolean = QuietCheck
+        _QuietCheck = Not showErrors
+        Dim valid As Boolean
+        Try
+            valid = Validate()
+        Finally
+            _QuietCheck = wasQuiet
+        End Try
         If Not showErrors Then
             ClearError()
         End If
         Return valid
     End Function
+
+    ''' <summary>
+    ''' True while ValidateView(False) runs: the page's validation messages (ShowMessage) are not shown then.
+    ''' </summary>
+    Protected ReadOnly Property QuietCheck As Boolean
 
     ''' <summary>
     ''' The page's banner title (FormView.Title), as the page designers set it.

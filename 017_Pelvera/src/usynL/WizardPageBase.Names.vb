@@ -76,9 +76,10 @@ Partial Public Class WizardPageBase
 
     ''' <summary>
     ''' Shows a validation message for a control (FormView.ShowErrorMessage); without the error
-    ''' provider only the message box is shown.
+    ''' provider only the message box is shown; nothing during a quiet recheck (ValidateView(False)).
     ''' </summary>
     Protected Sub ShowMessage(ByVal targetControl As Control, ByVal message As String, Optional ByVal caption As String = "", Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Exclamation)
+        If QuietCheck Then Return
         If ErrorProviderAvailable Then
             ShowErrorMessage(targetControl, message, caption, buttons, icon)
         Else
