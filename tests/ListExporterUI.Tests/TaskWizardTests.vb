@@ -32,6 +32,47 @@ Public Class TaskWizardTests
         Assert.IsType(Of App.Export.Forms.ExportOptionsPage3)(shownPage)
     End Sub
 
+    ''' <summary>
+    ''' The list export wizard's steps follow the task's choices (ExportTaskView.Validate): a saved task that exports
+    ''' neither files nor a metadata file drops the five file and metadata-file steps of the twelve, leaving seven.
+    ''' </summary>
+    <Fact>
+    Public Sub ASavedTaskWithoutFilesOrMetadataOpensWithSevenSteps()
+        Dim taskName As String = "t20-wizard-" & Guid.NewGuid().ToString("N")
+        Dim taskType As String = App.Strings.StringTable.ExportTaskViewType()
+        Dim saved As Pelvera.SPListX.Exporting.Model.TaskSettings = Pelvera.SPListX.Exporting.Model.TaskSettings.CreateTaskSettings(String.Empty, taskType)
+        saved.SetTaskName(taskName)
+        saved.FileOptions.ExportPhysicalFile = False
+        saved.Metadata.CreateMetadataFile = False
+        Assert.True(saved.Save())
+        Dim banner As String = Nothing
+        Try
+            Dim wizard As App.Core.ITaskWizard = New TaskWizard.TaskWizardHost()
+            wizard.TaskName = taskName
+            wizard.TaskType = taskType
+            Using timer As New Timer With {.Interval = 50}
+                AddHandler timer.Tick, Sub()
+                                           For Each openForm As Form In Application.OpenForms
+                                               Dim shown As TaskWizard.TaskWizardForm = TryCast(openForm, TaskWizard.TaskWizardForm)
+                                               If shown IsNot Nothing AndAlso shown.Visible AndAlso banner Is Nothing Then
+                                                   timer.Stop()
+                                                   banner = shown.Controls.Find(App.Strings.StringTable.BannerTitleLabelName(), True)(0).Text
+                                                   shown.DialogResult = DialogResult.OK
+                                                   Exit For
+                                               End If
+                                           Next
+                                       End Sub
+                timer.Start()
+                wizard.ShowWizard()
+            End Using
+        Finally
+            System.IO.Directory.Delete(System.IO.Path.GetDirectoryName(saved.GetSettingsPath()), True)
+        End Try
+        ' The banner reads "<step> 1 <of> 7: <page title>".
+        Assert.NotNull(banner)
+        Assert.EndsWith("7", banner.Substring(0, banner.IndexOf(": ")))
+    End Sub
+
     <Fact>
     Public Sub LauncherNewTaskOpensTheSameWizard()
         Dim shownPage As Control = Nothing
