@@ -226,6 +226,50 @@ Namespace Pelvera.SharePoint.Remoting.Search
         xml
         TIFF
         Mypage
+        ' 015's advanced search rule page's kinds (searches by a property of the items), values of their own.
+        CustomCondition
+        ContentTypeSearch
+        TitleSearch
+        AddedSearch
+        ModifiedSearch
+        ModificationById
+        SharedWith
+        CheckedOutTo
+        Approval
+        Createdby
+        Modifiedby
+        CheckedoutBy
+        Audience
+        AddedById
+        AllVersionsSearch
+        ReadableString
+        ReadableStringandType
+        Path
+        ContentClassSearch
+        OnlyFileExtension
+        WorkflowInstanceId
+        Rank
+        ' 015's search rule editor's result kinds (all content under its name; the others values of their own).
+        All = AllResults
+        Solution = 73
+        Web
+        DocumentCenter
+        Package
+        Assembly
+        PersonalSite
+        ListItem
+        Generic
+        PageLayout
+        SearchSite
+        SiteDefinition
+        CatalogProduct
+        Resource
+        List
+        WorkspaceTemplate
+        LinkResult
+        PeopleResult
+        UserProfile
+        Folder
     End Enum
 
 End Namespace
