@@ -538,7 +538,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
 End Namespace
 
 Namespace Pelvera.DMS
-    ''' <summary>The item-selection dialog's log and column names (placeholders: their own names).</summary>
+    ''' <summary>The item-selection dialog's (and AddSpecificValue's) log, column and action names (placeholders: their own names).</summary>
     Partial Public Module Constants
         Public Const MODULE_NAME As String = NameOf(MODULE_NAME)
         Public Const COMMAND_ADD As String = NameOf(COMMAND_ADD)
@@ -552,6 +552,8 @@ Namespace Pelvera.DMS
         Public Const FUNTION_REMOVEALLITEMSTOIMPORT As String = NameOf(FUNTION_REMOVEALLITEMSTOIMPORT)
         Public Const FilesystemImporttoLibraryImageKey_Drive As String = NameOf(FilesystemImporttoLibraryImageKey_Drive)
         Public Const FilesystemImporttoLibraryImageKey_CFSRoot As String = NameOf(FilesystemImporttoLibraryImageKey_CFSRoot)
+        ' AddSpecificValue's preset action of a destination column.
+        Public Const Remove As String = NameOf(Remove)
     End Module
 End Namespace
 

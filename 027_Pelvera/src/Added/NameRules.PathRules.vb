@@ -9,5 +9,13 @@ Namespace NameRules
         Public Shared Function IsValidName(ByVal name As String) As Boolean
             Return name.IndexOfAny(System.IO.Path.GetInvalidFileNameChars()) < 0
         End Function
+
+        ''' <summary>
+        ''' The rename dialog's character check (RenameDocumentForm, its only caller): as that caller reads it, False when
+        ''' the name holds a character that a file name may not hold (the dialog then shows its invalid-characters message).
+        ''' </summary>
+        Public Shared Function InvalidCharsExist(ByVal name As String) As Boolean
+            Return IsValidName(name)
+        End Function
     End Class
 End Namespace

@@ -24,6 +24,12 @@ namespace Pelvera.DMS
             LockWindowUpdate(grid.Handle);
         }
 
+        /// <summary>Releases the lock BeginUpdate set (027's SelectItemsToReimportDialog pairs the two).</summary>
+        public static void EndUpdate(DataGridView grid)
+        {
+            LockWindowUpdate(IntPtr.Zero);
+        }
+
         /// <summary>Sizes the grid's columns to their content once it is filled.</summary>
         public static void ResizeGridView(DataGridView grid)
         {

@@ -35,7 +35,7 @@ Public Class AddSpecificValue
         For Each val As String In m_SelectedColumns.Keys
             ' Cells follow the grid's column order Value, Destination, DNE, so each key lands
             ' under Destination, with Value blank and the action preset to Remove.
-            Me.SpecificDataGridView.Rows.Add("", val, Constants.Remove)
+            Me.SpecificDataGridView.Rows.Add("", val, Pelvera.DMS.Constants.Remove)
         Next
     End Sub
 

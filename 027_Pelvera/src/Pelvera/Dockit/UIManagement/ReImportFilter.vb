@@ -436,7 +436,7 @@ Public Class ReImportFilter
                 ' Save returns False.
                 Try
                     If System.IO.File.Exists(_taskSettings.TaskSettingsFolderPath & "\ReimportErrorActivity.csv") Then
-                        IO.File.Delete(_taskSettings.TaskSettingsFolderPath & "\ReimportErrorActivity.csv")
+                        System.IO.File.Delete(_taskSettings.TaskSettingsFolderPath & "\ReimportErrorActivity.csv")
                     End If
                 Catch exe As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ReImportFilter",
@@ -449,7 +449,7 @@ Public Class ReImportFilter
 
                 Try
                     If System.IO.File.Exists(_taskSettings.TaskSettingsFolderPath & "\ReimportActivity.csv") Then
-                        IO.File.Delete(_taskSettings.TaskSettingsFolderPath & "\ReimportActivity.csv")
+                        System.IO.File.Delete(_taskSettings.TaskSettingsFolderPath & "\ReimportActivity.csv")
                     End If
                 Catch exe As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("ReImportFilter",

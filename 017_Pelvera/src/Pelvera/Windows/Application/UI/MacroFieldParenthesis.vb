@@ -54,6 +54,8 @@ Namespace Pelvera.Windows.Application.UI
         BackgroundWorker = CreateNewThreadEverytime
         ' 027's SelectItemsDialog runs its listings on one (a new thread).
         SingleThread = SingleThreadUsage
+        ' 027's ReImportFilter loads its rows so (a new thread).
+        Auto = CreateNewThreadEverytime
     End Enum
 
 End Namespace
