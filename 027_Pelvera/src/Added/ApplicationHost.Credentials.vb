@@ -63,3 +63,15 @@ Namespace Dialogs
     End Class
 
 End Namespace
+
+Namespace Pelvera.Dockit.UIManagement.Dialogs
+
+    ''' <summary>
+    ''' The credential profiles' manager as LoadFromDCDialog names it: SharePointConnection.CredentialManagerForm (Friend: 039,
+    ''' which imports this namespace, has its own ProfileManagerDialog).
+    ''' </summary>
+    Friend Class ProfileManagerDialog
+        Inherits SharePointConnection.CredentialManagerForm
+    End Class
+
+End Namespace

@@ -56,6 +56,10 @@ Namespace Pelvera.Windows.Application.UI
         SingleThread = SingleThreadUsage
         ' 027's ReImportFilter loads its rows so (a new thread).
         Auto = CreateNewThreadEverytime
+        ' 027's LoadFromFileDialog reads its metadata file so (a new thread, like every value but ReuseExistingThreadAlways).
+        CurrentThread = CreateNewThreadEverytime
+        ' 027's LoadFromDCDialog reads the directory's accounts so (a new thread).
+        CreateThread = CreateNewThreadEverytime
     End Enum
 
 End Namespace
