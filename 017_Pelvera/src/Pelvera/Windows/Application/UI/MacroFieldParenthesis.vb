@@ -60,6 +60,8 @@ Namespace Pelvera.Windows.Application.UI
         CurrentThread = CreateNewThreadEverytime
         ' 027's LoadFromDCDialog reads the directory's accounts so (a new thread).
         CreateThread = CreateNewThreadEverytime
+        ' 027's metadata viewers read their pages so (a new thread).
+        SeparateThread = CreateNewThreadEverytime
     End Enum
 
 End Namespace
