@@ -2,7 +2,7 @@
 ' and MetadataForm) call and no file holds, each joined to the built class that does that work:
 ' - MetadataFileReader: 020's FileInfoFetcher, the metadata file reader this version's ShowMetadataForm uses (file and
 '   sheet set, checked and counted, read a page at a time, sheet names);
-' - GridNativeHelper: the grid helpers of 020 (the painting lock of Pelvera.DMS.GridView – a handle locks, IntPtr.Zero
+' - GridNativeHelper (also the re-import lists': ReimportActivityForm, ReimportContentDialog): the grid helpers of 020 (the painting lock of Pelvera.DMS.GridView – a handle locks, IntPtr.Zero
 '   releases –, DocumentTools.DataGridHelper's column sizing);
 ' - ImportModel.ContentPageReader: 010's IReadPage (a task's content and metadata read a page at a time; its members are
 '   the ones MetadataBrowserForm calls);
@@ -53,6 +53,16 @@ Namespace AppEnvironmentHost
         ''' <summary>Locks painting of a window; IntPtr.Zero ends the lock.</summary>
         Public Shared Sub LockWindowUpdate(ByVal handle As IntPtr)
             Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Sub
+
+        ''' <summary>The same painting lock, as the re-import lists name it around their filling.</summary>
+        Public Shared Sub SetUpdateHandle(ByVal handle As IntPtr)
+            Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Sub
+
+        ''' <summary>Keeps the filled widths, widens narrow columns and unlocks painting (020's DataGridHelper).</summary>
+        Public Shared Sub AutoSizeColumns(ByVal grid As DataGridView)
+            DataGridHelper.AutoSizeColumns(grid)
         End Sub
 
         ''' <summary>The same painting lock, as the metadata viewers name it around their refresh.</summary>

@@ -14,6 +14,12 @@ namespace Pelvera.Dockit.Importing.Model
             get { return _table; }
         }
 
+        /// <summary>The same table, as 027's ReimportActivityForm reads it (GetActivityDatas().GetTable()).</summary>
+        public System.Data.DataTable GetTable()
+        {
+            return _table;
+        }
+
         private static System.Data.DataTable CreateTable()
         {
             var table = new System.Data.DataTable("ErrorItemsToFixOnReimport");
