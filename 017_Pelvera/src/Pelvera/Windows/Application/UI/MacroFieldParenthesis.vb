@@ -63,6 +63,14 @@ Namespace Pelvera.Windows.Application.UI
         ' 022's value pickers: CustomMetadataValuesDialog loads on the background thread, MutlilineMetadataValuesDialog on a new one.
         UseBackgroundThread = BackgroundThread
         IfApplicationIsClosed = CreateNewThreadEverytime
+        ' 027's ReImportFilter loads its rows so (a new thread).
+        Auto = CreateNewThreadEverytime
+        ' 027's LoadFromFileDialog reads its metadata file so (a new thread, like every value but ReuseExistingThreadAlways).
+        CurrentThread = CreateNewThreadEverytime
+        ' 027's LoadFromDCDialog reads the directory's accounts so (a new thread).
+        CreateThread = CreateNewThreadEverytime
+        ' 027's metadata viewers read their pages so (a new thread).
+        SeparateThread = CreateNewThreadEverytime
     End Enum
 
 End Namespace
