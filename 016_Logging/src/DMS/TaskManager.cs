@@ -8,9 +8,10 @@ namespace Pelvera.DMS
 	/// <summary>
 	/// Folders and files where the task wizards and engines keep their tasks, histories, templates and
 	/// settings, and the scheduler that runs saved tasks. The data root is the common application data
-	/// folder (Pelvera\DocKIT), or the folder named by the PELVERA_DATA_ROOT environment variable.
+	/// folder (Pelvera\DocKIT), or the folder named by the PELVERA_DATA_ROOT environment variable. Not a static class:
+	/// 027's task settings page creates one (TaskSettingsPage.2.vb).
 	/// </summary>
-	public static class TaskManager
+	public class TaskManager
 	{
 		public const string DEFAULT_TEMPLATE = "Default";
 

@@ -173,6 +173,12 @@ Namespace PelveraTaskScheduler
         AtLogOn = IAtLogonScheduleTask
         OnWindowsLogon = IAtLogonScheduleTask
         Idle = IOnIdleScheduleTask
+        ' The names of 027's task settings page (Wizard/Pages/TaskSettingsPage): monthly on days / on a week part, at idle time.
+        MonthDays = IMonthlyRunSchedule
+        MonthOn = IMonthlyDOWRunSchedule
+        MonthlyDOW = IMonthlyDOWRunSchedule
+        OnIdle = IOnIdleScheduleTask
+        AtIdleTime = IOnIdleScheduleTask
     End Enum
 
     ''' <summary>
