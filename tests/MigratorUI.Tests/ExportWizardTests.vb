@@ -51,4 +51,34 @@ Public Class ExportWizardTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SharePointViewsPageSavesTheSelectedViewsOneALine()
+        Dim settings As New TaskSettings()
+        Using page As New ExportWizard.SharePointViewsPage("SharePointViews", settings)
+            page.Load()
+            Find(Of RadioButton)(page, "RadioValueSelected_1292").Checked = True
+            Dim views As TextBox = Find(Of TextBox)(page, "TxtSelectedView_9128")
+            ' The box shows its prompt until the first change clears it (as focusing it does).
+            views.Text = String.Empty
+            views.Text = "All Items" & vbCrLf & "Open Tasks"
+            page.Save()
+        End Using
+
+        Assert.Equal(ExportSharePointViewsOptions.ExportSelected, settings.Metadata.ExportSharePointViews)
+        Assert.Equal(New String() {"All Items", "Open Tasks"}, settings.Metadata.Views.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub BulkExportVersionPageSavesTheLastMajorVersionThroughThePageInterface()
+        Dim settings As New TaskSettings()
+        Using page As New ExportWizard.BulkExportVersionPage("BulkExportVersion", settings)
+            Dim wizardPage As Wizard.IWizardPage = page
+            wizardPage.Load()
+            Find(Of RadioButton)(page, ExportWizard.Strings2.GetThirdVersionRadioName()).Checked = True
+            wizardPage.Save()
+        End Using
+
+        Assert.Equal(BulkExportVersionOption.BulkExportVersion.LastMajor, settings.BulkExportVersion.option)
+    End Sub
+
 End Class

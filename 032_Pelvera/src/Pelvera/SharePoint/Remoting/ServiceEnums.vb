@@ -154,6 +154,8 @@ Namespace Pelvera.SharePoint.Remoting.Search
         WindowsServer2008Search = StandardSearch
         SharePointSearch = StandardSearch
         [Default] = FASTSearch
+        ' 027's SelectItemsDialog designer sets its destination tree so: the standard search service.
+        Search = StandardSearch
     End Enum
 
     Public Enum QueryType
