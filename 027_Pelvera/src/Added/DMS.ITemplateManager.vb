@@ -1,5 +1,5 @@
 ' Written from its callers (022's Wizards/TaskWizardManager, 039's IncrementalUpdateSettings and its own
-' TaskWizardManager): in 022, the lowest project both see.
+' TaskWizardManager, 027's Wizard/Pages/MappingPage): in 027, the lowest project all of them see.
 Namespace Pelvera.DMS
 
     ''' <summary>

@@ -1,8 +1,9 @@
 ' Written from its callers (the pages of Pelvera/Dockit/UIManagement/Wizard/Pages); the first commit holds none of these types.
 ' - WizardContainer: the form that hosts a navigator's pages (they read WizardContainer.GetWizardObjectIsNewValue(ParentForm)
 '   and ParentForm.WizardBaseObject.ISNewTask). Laid out and wired like the migrator's host (039 LibraryTaskWizard).
-' The wizard's session object (WizardBaseObject: TaskName, ApplicationPath, TaskType, ISNewTask, ShowWizard) is 020's
-' DocumentTools.ITaskWizard, the contract the other task wizards' sessions have too.
+' The wizard's session object (WizardBaseObject: TaskName, ApplicationPath, TaskType, ISNewTask, ShowWizard, TemplateMgr) is
+' ITaskWizardSession (below): 020's DocumentTools.ITaskWizard, the contract the other task wizards' sessions have too, with the
+' template manager.
 Imports Pelvera.Windows.Application.UI
 
 Namespace Pelvera.Dockit.UIManagement.Wizard
@@ -45,7 +46,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard
         End Sub
 
         ''' <summary>The wizard's session; the pages read ISNewTask from it.</summary>
-        Public Property WizardBaseObject As Global.DocumentTools.ITaskWizard
+        Public Property WizardBaseObject As ITaskWizardSession
 
         ''' <summary>The panel a navigator shows its pages in (NavigatorBase's containerPanel).</summary>
         Public ReadOnly Property ContainerPanel As Panel
@@ -109,4 +110,13 @@ Namespace Pelvera.Dockit.UIManagement.Wizard
             End If
         End Sub
     End Class
+
+    ''' <summary>
+    ''' The wizard's session as the pages read it: 020's ITaskWizard (ISNewTask …) and the mapping-template manager the
+    ''' launcher hands in (MappingPage opens it; 022's IWizardManager has the same member).
+    ''' </summary>
+    Public Interface ITaskWizardSession
+        Inherits Global.DocumentTools.ITaskWizard
+        Property TemplateMgr() As Pelvera.DMS.ITemplateManager
+    End Interface
 End Namespace

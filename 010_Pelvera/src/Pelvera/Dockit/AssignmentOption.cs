@@ -3,6 +3,10 @@ namespace Pelvera.Dockit
 	public enum AssignmentOption
 	{
 		RespectiveLevels,
-		Consolidate
+		Consolidate,
+		// The names of 027's permission pages (Wizard/Pages/PermissionOptionsPage, MappingPage).
+		AsSource = RespectiveLevels,
+		DirectFromSource = RespectiveLevels,
+		Consolidated = Consolidate
 	}
 }

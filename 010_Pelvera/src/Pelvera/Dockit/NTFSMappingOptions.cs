@@ -4,6 +4,10 @@ namespace Pelvera.Dockit
 	{
 		DoNotAssignNTFSPermissions,
 		AssignFromMetadataFile,
-		AssignFromMapping
+		AssignFromMapping,
+		// The names of 027's permission pages (Wizard/Pages/PermissionOptionsPage, MappingPage).
+		DoNoMigrateNTFSPermission = DoNotAssignNTFSPermissions,
+		MigrateNTFSPermissionFromSourceToDestinationRootFolder = AssignFromMapping,
+		MapByNameWithDestSharePermissions = AssignFromMapping
 	}
 }

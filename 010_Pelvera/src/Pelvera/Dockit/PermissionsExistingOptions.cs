@@ -4,6 +4,10 @@ namespace Pelvera.Dockit
 	{
 		Skip,
 		Merge,
-		Replace
+		Replace,
+		// The names of 027's permission pages (Wizard/Pages/PermissionOptionsPage, MappingPage).
+		SkipExistingPermissions = Skip,
+		MergeWithExistingPermissions = Merge,
+		ReplaceExistingPermissionsWithSource = Replace
 	}
 }
