@@ -118,6 +118,14 @@ namespace Pelvera.DocKIT
             TotalReordCount = table.Rows.Count;
             return table.Columns.Count > 0;
         }
+
+        /// <summary>The same check on the given file and sheet (027's LoadFromFileDialog), which become the fetcher's file.</summary>
+        public static bool IsValidMetadataTable(string metadataFile, string sheetName, bool isMetadataFile)
+        {
+            MetadataFile = metadataFile;
+            MetaddataSheetName = sheetName;
+            return IsValidMetadataTable();
+        }
     }
 }
 

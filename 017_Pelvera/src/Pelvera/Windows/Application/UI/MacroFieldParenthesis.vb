@@ -52,6 +52,8 @@ Namespace Pelvera.Windows.Application.UI
         SingleThreadUsage
         ' 027's LoadFromDCDialog names the first one (a new thread every time).
         CreateThread = CreateNewThreadEverytime
+        ' 027's LoadFromFileDialog reads its metadata file on the thread it has (the existing one).
+        CurrentThread = ReuseExistingThreadAlways
         ' 039's item options page: a new thread, like every value but ReuseExistingThreadAlways.
         UseSeparateThread = CreateNewThreadEverytime
         ' 027's SourceBrowserForm runs its folder scans as a long process on a thread of their own.

@@ -180,7 +180,7 @@ Partial Public Class LoadFromFileDialog
         Try
             ExternalMetadataFileSelectorDialog.Title = Resources.MetadataFileSelectorDialog
 
-            If ExternalMetadataFileSelectorDialog.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+            If ExternalMetadataFileSelectorDialog.ShowDialog = System.Windows.Forms.DialogResult.Cancel Then
                 ' OpenFileDialog can change the process current directory, so it is reset on
                 ' cancel as well as on success.
                 Environment.CurrentDirectory = TaskManager.CommonUserDataPath
