@@ -24,6 +24,13 @@ namespace Pelvera.DMS
             LockWindowUpdate(grid.Handle);
         }
 
+        /// <summary>Releases the lock BeginUpdate took and redraws the grid.</summary>
+        public static void EndUpdate(DataGridView grid)
+        {
+            LockWindowUpdate(IntPtr.Zero);
+            grid.Refresh();
+        }
+
         /// <summary>Sizes the grid's columns to their content once it is filled.</summary>
         public static void ResizeGridView(DataGridView grid)
         {
