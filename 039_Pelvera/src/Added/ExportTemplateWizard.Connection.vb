@@ -292,3 +292,51 @@ Namespace f
     End Class
 
 End Namespace
+
+Namespace ActivityLogReports
+
+    ''' <summary>
+    ''' The migration rule editor as the template wizard's metadata migration page opens it: ActivityLogExport's
+    ''' RuleEditorForm for the list, folder or item rules (never the web's), with its title, banner and import label
+    ''' under the page's (hashed) names, in the order the page sets them.
+    ''' </summary>
+    Public Class RuleEditorDialog
+        Inherits ActivityLogExport.RuleEditorForm
+
+        Public Sub New(ByVal settings As Pelvera.XPlica.Exporting.Model.TaskSettings, ByVal listTask As Boolean, ByVal folderTask As Boolean, ByVal itemTask As Boolean)
+            MyBase.New(settings, listTask, folderTask, itemTask, False)
+        End Sub
+
+        Public WriteOnly Property ghR9EZ() As String
+            Set(ByVal value As String)
+                FormTitle = value
+            End Set
+        End Property
+
+        Public WriteOnly Property vuLWdZ() As String
+            Set(ByVal value As String)
+                BannerText = value
+            End Set
+        End Property
+
+        Public WriteOnly Property hxx() As String
+            Set(ByVal value As String)
+                ImportLabelText = value
+            End Set
+        End Property
+
+    End Class
+
+End Namespace
+
+Namespace Logging
+
+    Partial Public NotInheritable Class LogService
+
+        Public Shared Function eWkNW() As Pelvera.Windows.Application.Logging.IErrorLogWriter
+            Return Instance
+        End Function
+
+    End Class
+
+End Namespace

@@ -95,9 +95,9 @@ Public Partial Class MetadataMigrationPage
     ''' These three are filled only by LoadTaskCondition, so Save expects Load to have run first; if
     ''' it has not, the setting access in Save throws and is caught and logged there.
     ''' </summary>
-    Private _listMigrationResourceSetting As Pelvera.XPlica.Exporting.Model.MigrationResourceSetting
-    Private _folderMigrationResourceSetting As Pelvera.XPlica.Exporting.Model.MigrationResourceSetting
-    Private _itemMigrationResourceSetting As Pelvera.XPlica.Exporting.Model.MigrationResourceSetting
+    Private _listMigrationResourceSetting As Pelvera.XPlica.Exporting.Model.ListRuleSettings
+    Private _folderMigrationResourceSetting As Pelvera.XPlica.Exporting.Model.FolderRuleSettings
+    Private _itemMigrationResourceSetting As Pelvera.XPlica.Exporting.Model.ItemRuleSettings
     Private _TaskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
     Private _listMigrationRules As List(Of Pelvera.XPlica.Exporting.Model.MigrationRules)
     Private _folderMigrationRules As List(Of Pelvera.XPlica.Exporting.Model.MigrationRules)
