@@ -135,7 +135,7 @@ Namespace ItemImport
 
                 'Select the type of results to be returned for this search query
                 Select Case _taskSettings.SearchRuleSettings.SearchResultsType
-                    Case UI.SearchResultType.People
+                    Case Search.SearchResultType.People
                         'Search scope
                         If _taskSettings.SearchRuleSettings.SearchEnumeration <> SearchEnumerationLevel.None Then
                             If Not String.IsNullOrEmpty(_refinerText) Then
@@ -450,7 +450,7 @@ Namespace ItemImport
             LoggedOnUserDropDownButton.Text = Environment.UserDomainName & StringTable.DecodeAt8050Len2() & Environment.UserName
             ' The logged-on account is recorded so trial searches run under the same user.
             _taskSettings.SourceSite.DomainUserNameToPerformTrialSearch = LoggedOnUserDropDownButton.Text
-            SearchForm.SearchCredentials = CredentialCache.DefaultCredentials
+            SearchResultsUI.SearchResultForm.Credentials = CredentialCache.DefaultCredentials
             ConnectToSite()
         End Sub
 

@@ -108,3 +108,22 @@ Namespace WizardFramework
     End Class
 
 End Namespace
+
+Namespace usynL
+
+    ''' <summary>The button flags under the name the export template wizard's destination site page implements them by.</summary>
+    Public Interface IConnectionPage
+        Inherits IWizardViewTransition
+    End Interface
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The button flags under the name the export template wizard's template settings page implements them by, with its check.</summary>
+    Public Interface IWizardViewBase
+        Inherits IWizardViewTransition
+        Function Validate() As Boolean
+    End Interface
+
+End Namespace

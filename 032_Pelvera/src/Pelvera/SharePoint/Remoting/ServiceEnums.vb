@@ -153,7 +153,10 @@ Namespace Pelvera.SharePoint.Remoting.Search
         SharepointServer2010Search = EnterpriseSearch
         WindowsServer2008Search = StandardSearch
         SharePointSearch = StandardSearch
+        SharePoint = StandardSearch
         [Default] = FASTSearch
+        ' 027's SelectItemsDialog designer sets its destination tree so: the standard search service.
+        Search = StandardSearch
     End Enum
 
     Public Enum QueryType
@@ -197,6 +200,76 @@ Namespace Pelvera.SharePoint.Remoting.Search
         SiteManagement
         Surveys
         WebPages
+        ' The names 015's search rule page offers (result sources of the newer servers): those with a type above
+        ' under its name, the others values of their own.
+        Crawl = AllResults
+        Document = AllDocuments
+        Word = WordDocuments
+        Excel = ExcelDocuments
+        PowerPoint = PowerPointPresentation
+        Image = Pictures
+        ' 015's items editor names the contacts' results People.
+        People = Contacts
+        Grouped = 35
+        High
+        Sponsored
+        Top
+        Article
+        File
+        Visio
+        OneNote
+        Video
+        Text
+        Json
+        pdf
+        Data
+        xml
+        TIFF
+        Mypage
+        ' 015's advanced search rule page's kinds (searches by a property of the items), values of their own.
+        CustomCondition
+        ContentTypeSearch
+        TitleSearch
+        AddedSearch
+        ModifiedSearch
+        ModificationById
+        SharedWith
+        CheckedOutTo
+        Approval
+        Createdby
+        Modifiedby
+        CheckedoutBy
+        Audience
+        AddedById
+        AllVersionsSearch
+        ReadableString
+        ReadableStringandType
+        Path
+        ContentClassSearch
+        OnlyFileExtension
+        WorkflowInstanceId
+        Rank
+        ' 015's search rule editor's result kinds (all content under its name; the others values of their own).
+        All = AllResults
+        Solution = 73
+        Web
+        DocumentCenter
+        Package
+        Assembly
+        PersonalSite
+        ListItem
+        Generic
+        PageLayout
+        SearchSite
+        SiteDefinition
+        CatalogProduct
+        Resource
+        List
+        WorkspaceTemplate
+        LinkResult
+        PeopleResult
+        UserProfile
+        Folder
     End Enum
 
 End Namespace
@@ -254,6 +327,9 @@ Namespace Pelvera.SharePoint.Remoting.UI
     Public Enum PropertyComeFrom
         SharePointSystemFields = 0
         UserDefinedFields
+        ' 015's search rule page: a column of the task's metadata file, and a SharePoint property (a system field).
+        MetadataColumn
+        SharePointProperty = SharePointSystemFields
     End Enum
 
     Public Enum FieldComeFrom
