@@ -1,6 +1,10 @@
 ' The list updater's start, written: the window that hosts the updater's screens and lists its tasks is not in the
 ' first commit. It runs part 022's licence check (Licensing.LicenseChecker) and opens, for the named task, what that
 ' host opens:
+'     ListUpdater.exe <task> <task type> [<action>]              the task's wizard (022 Wizards.TaskWizardManager, which
+'                                                                picks the wizard by the task type); a name that no saved
+'                                                                task has opens the wizard for a new task, whose action
+'                                                                (its sub task type, e.g. Update) the third argument names
 '     ListUpdater.exe <task> <task type> copy <new task name>    the task copier (022 ActivityLogExport.TaskCopier)
 ' A saved task runs through 002 (AppText.exe <task>).
 Imports Pelvera.Windows.Application.Logging
@@ -43,7 +47,21 @@ Module Startup
         If arguments.Length = 4 AndAlso String.Equals(arguments(2), "copy", StringComparison.OrdinalIgnoreCase) Then
             Return CopyTask(taskName, taskType, arguments(3))
         End If
+        If arguments.Length <= 3 Then
+            Return ShowTaskWizard(taskName, taskType, If(arguments.Length = 3, arguments(2), String.Empty))
+        End If
         Return False
+    End Function
+
+    ''' <summary>Opens the task's wizard; True when it was finished (the task saved).</summary>
+    Friend Function ShowTaskWizard(ByVal taskName As String, ByVal taskType As String, ByVal action As String) As Boolean
+        Dim manager As New Pelvera.Dockit.AllList.UIManagement.Wizards.TaskWizardManager()
+        manager.ApplicationPath = Application.StartupPath
+        manager.IsNewTask = Not Pelvera.DMS.TaskManager.IsTaskExists(taskName)
+        manager.TaskName = If(manager.IsNewTask, String.Empty, taskName)
+        manager.TaskType = taskType
+        manager.SubTaskType = action
+        Return manager.ShowWizard() = DialogResult.OK
     End Function
 
     ''' <summary>

@@ -5,6 +5,7 @@ Imports Pelvera.Windows.Application.Logging
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
+''' The list updater's start (starts/ListUpdater), behind its licence check (Startup.Run).
 ''' Job 6, copy a task under a new name: the start (starts/ListUpdater) with the arguments
 ''' "task type copy new-name", behind its licence check, through 022's task copier.
 ''' </summary>
@@ -44,5 +45,66 @@ Public Class StartTests
             End Try
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Job 2, a quick (rule-based) update task: a task name that no saved task has opens the quick-update wizard
+    ''' (TaskWizardManager picks it for every type but the library one) on its first page, the account page, with
+    ''' Finish off until the task is defined; cancelling saves nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub TaskAndTypeOpenTheQuickUpdateWizardOnItsAccountPage()
+        Dim shown As Tuple(Of String, String, Boolean) = RunInDataFolder(Function() ListUpdater.Startup.Run({"Contacts", "AllListUpdatingTask"}), "QuickUpdateTaskWizard")
+        Assert.Equal("UrlCredentialView", shown.Item2)
+        Assert.False(shown.Item3)
+    End Sub
+
+    ''' <summary>
+    ''' Job 1, a batch update task from a lookup file: the library task type (TaskWizardManager's LibraryTaskTypeName,
+    ''' a placeholder) with the action Update opens the library wizard on its first page, the lookup file's load options.
+    ''' </summary>
+    <Fact>
+    Public Sub LibraryTypeWithAnActionOpensTheBatchWizardOnItsLoadOptionsPage()
+        Dim shown As Tuple(Of String, String, Boolean) = RunInDataFolder(Function() ListUpdater.Startup.Run({"Contacts", "LibraryTaskTypeName", "Update"}), "LibraryTaskWizard")
+        Assert.Equal("MappingLoadOption", shown.Item2)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the start in a data folder of its own; once the wizard form is shown, notes its type, the page in its
+    ''' page panel and whether Finish is on, and cancels it. Run must then answer False (nothing saved).
+    ''' </summary>
+    Private Shared Function RunInDataFolder(ByVal start As Func(Of Boolean), ByVal wizardName As String) As Tuple(Of String, String, Boolean)
+        Dim root As String = Path.Combine(Path.GetTempPath(), "allListStart_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(root)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", root)
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = root
+        Dim shown As Tuple(Of String, String, Boolean) = Nothing
+        Try
+            Using timer As New Timer()
+                timer.Interval = 200
+                AddHandler timer.Tick, Sub()
+                                           Dim wizard As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(open) open.GetType().Name = wizardName)
+                                           If wizard Is Nothing OrElse shown IsNot Nothing Then Return
+                                           Dim pages As Control = wizard.Controls.Find("ContainerPanel", True).Single()
+                                           Dim page As String = If(pages.Controls.Count > 0, pages.Controls(0).GetType().Name, String.Empty)
+                                           shown = Tuple.Create(wizard.GetType().Name, page, wizard.Controls.Find("FinishButton", True).Single().Enabled)
+                                           wizard.DialogResult = DialogResult.Cancel
+                                       End Sub
+                timer.Start()
+                Assert.False(start())
+                timer.Stop()
+            End Using
+            Assert.NotNull(shown)
+            Assert.False(Directory.Exists(Path.Combine(root, "Tasks", "Contacts")))
+            Return shown
+        Finally
+            ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+            ErrorLog.ActiveErrorLogWriter = Nothing
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
+            Try
+                Directory.Delete(root, True)
+            Catch
+            End Try
+        End Try
+    End Function
 
 End Class
