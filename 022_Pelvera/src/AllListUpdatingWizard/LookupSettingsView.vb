@@ -22,7 +22,7 @@ Partial Public Class LookupSettingsView
 
 #Region "Fields"
     Private _TaskSettings As TaskSettings
-    Private _MetadataSettings As MetadataSettings
+    Private _MetadataSettings As Pelvera.DocKIT.AllList.Updating.Model.MetadataSettings
     Private _FolderOptions As FolderOptions
     Private _NewMappingTable As DataTable
     Private _TaskType As String
@@ -75,7 +75,7 @@ Partial Public Class LookupSettingsView
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack As Boolean
+    Public ReadOnly Property ValidateOnBack As Boolean Implements IWizardViewTransition.ValidateOnBack
         Get
             Return False
         End Get

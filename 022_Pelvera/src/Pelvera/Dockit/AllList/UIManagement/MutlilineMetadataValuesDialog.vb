@@ -7,7 +7,7 @@ Friend Class MutlilineMetadataValuesDialog
     Private WithEvents processStatusUpdater As ProcessStatusUpdater = New _
                         ProcessStatusUpdater(winApplication.Mode, ProcessStartThreadUsage.IfApplicationIsClosed)
 
-    Public Sub New(ByVal field As SharePoint.Remoting.FieldInfo, ByVal fieldValues As String)
+    Public Sub New(ByVal field As ISharePointField, ByVal fieldValues As String)
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
