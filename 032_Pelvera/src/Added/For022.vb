@@ -235,3 +235,62 @@ Namespace Pelvera.SharePoint.Remoting
     End Class
 
 End Namespace
+
+' The term picker of the metadata options dialog (022's TaxonomySearchDialog) reads a taxonomy field as
+' DocField: its type, its name and its list (for the server's term search), and the terms of its term set
+' that carry a label (SPField.CollectTerms) as TermDetail, the label as Term.
+Namespace Pelvera.SharePoint.Remoting
+
+    Partial Public Class SPField
+
+        Public ReadOnly Property FieldType As String
+            Get
+                Return Type
+            End Get
+        End Property
+
+        ''' <summary>The field's internal name, which the server's term search takes with its list's ID.</summary>
+        Public ReadOnly Property FieldId As String
+            Get
+                Return InternalName
+            End Get
+        End Property
+
+        Public ReadOnly Property FieldOwner As SPList
+            Get
+                Return ParentList
+            End Get
+        End Property
+
+        Public Function GetAllTermsByLabel(ByVal termLabel As String) As List(Of TaxonomyServiceConsumer.TermDetails)
+            Return CollectTerms(termLabel)
+        End Function
+
+        Partial Public Class TaxonomyServiceConsumer
+
+            Partial Public Class TermDetails
+
+                Public ReadOnly Property Term As String
+                    Get
+                        Return TermLabel
+                    End Get
+                End Property
+
+            End Class
+
+        End Class
+
+    End Class
+
+    Partial Public Class SPList
+
+        ''' <summary>The list's ID, as the term picker hands it to the server's term search.</summary>
+        Public ReadOnly Property FieldId As Guid
+            Get
+                Return ID
+            End Get
+        End Property
+
+    End Class
+
+End Namespace

@@ -118,7 +118,7 @@ Partial Public Class TaxonomySearchDialog
                             ' When LoadTerms runs off the UI thread, the row goes through
                             ' GridView.AddRow instead of touching Rows directly.
                             If TermRecordsDatagridView.InvokeRequired Then
-                                GridView.AddRow(TermRecordsDatagridView, term)
+                                DocumentTools.DataGridHelper.AppendRow(TermRecordsDatagridView, term)
 
                             Else
                                 TermRecordsDatagridView.Rows.Add(term)
@@ -143,7 +143,7 @@ Partial Public Class TaxonomySearchDialog
                     term.Tag = Constants.labelTermNotFoundError
 
                     If TermRecordsDatagridView.InvokeRequired Then
-                        GridView.AddRow(TermRecordsDatagridView, term)
+                        DocumentTools.DataGridHelper.AppendRow(TermRecordsDatagridView, term)
 
                     Else
                         TermRecordsDatagridView.Rows.Add(term)
@@ -190,7 +190,7 @@ Partial Public Class TaxonomySearchDialog
                             term.Tag = termPath
 
                             If TermRecordsDatagridView.InvokeRequired Then
-                                GridView.AddRow(TermRecordsDatagridView, term)
+                                DocumentTools.DataGridHelper.AppendRow(TermRecordsDatagridView, term)
 
                             Else
                                 TermRecordsDatagridView.Rows.Add(term)
@@ -211,7 +211,7 @@ Partial Public Class TaxonomySearchDialog
                     term.Tag = Constants.labelTermNotFoundError
 
                     If TermRecordsDatagridView.InvokeRequired Then
-                        GridView.AddRow(TermRecordsDatagridView, term)
+                        DocumentTools.DataGridHelper.AppendRow(TermRecordsDatagridView, term)
 
                     Else
                         TermRecordsDatagridView.Rows.Add(term)
