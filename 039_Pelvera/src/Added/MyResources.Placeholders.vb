@@ -2781,9 +2781,10 @@ Namespace My.Resources
                 Return NameOf([LaunchXLSMenuItem_Text])
             End Get
         End Property
+        ' A file dialog's filter: its own name as the description, in the description|pattern form the dialog requires.
         Public Shared ReadOnly Property [LookupFileView_LookupFileSelectorDialog_Filter]() As String
             Get
-                Return NameOf([LookupFileView_LookupFileSelectorDialog_Filter])
+                Return NameOf([LookupFileView_LookupFileSelectorDialog_Filter]) & "|*.*"
             End Get
         End Property
         Public Shared ReadOnly Property [LookupFileView_LookupFileSelectorDialog_Title]() As String
