@@ -8,7 +8,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.SharePoint.Remoting.UI
 Imports Pelvera.SPListX.Exporting.Model
 
-Public Module ItemImportFormNames
+Friend Module ItemImportFormNames
 
     ' --- 032 SPTreeNode ---
     <Extension()> Public Function NodeType(ByVal node As SPTreeNode) As SPTreeNodeType
@@ -245,6 +245,15 @@ Public Module ItemImportFormNames
         reporter.ResetCancel()
     End Sub
 
+    ' --- 032 search rules as the advanced search rule page names them (013's SearchRuleSettings version) ---
+    <Extension()> Public Function SearchRules(ByVal settings As SearchRules) As List(Of Rules)
+        Return settings.Rules
+    End Function
+
+    <Extension()> Public Function [Operator](ByVal subRule As SubRules) As String
+        Return subRule.RuleOperator
+    End Function
+
     ' --- 013 TaskSettings: the task's type and its tables of items to export ---
     <Extension()> Public Function GetObjectType(ByVal task As TaskSettings) As String
         Return task.GetExportMode()
@@ -266,6 +275,38 @@ Public Module ItemImportFormNames
     ''' <summary>The search export page's name for the task's items to export.</summary>
     <Extension()> Public Function GetContent(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function GetSharePointSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    ''' <summary>The reader of the task's items sheet (013 ItemSource: pages of rows, the batch file's too).</summary>
+    <Extension()> Public Function GetPagewiseReader(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    ''' <summary>Opens the batch file's sheet and counts its rows (ItemSource.Open).</summary>
+    <Extension()> Public Function InitializeBatchInfo(ByVal items As App.ExportFilters.ItemSource, ByVal fileName As String, ByVal sheetName As String, ByRef rowCount As Long) As Boolean
+        Return items.Open(fileName, sheetName, rowCount)
+    End Function
+
+    ' The older batch page's names for the task's items and their reader.
+    <Extension()> Public Function lqsFS(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function BatchRecords(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function ReadBatchPayload(ByVal items As App.ExportFilters.ItemSource, ByVal fileName As String, ByVal sheetName As String, ByRef rowCount As Long) As Boolean
+        Return items.Open(fileName, sheetName, rowCount)
+    End Function
+
+    ''' <summary>The program's name, under the name the older batch page reads it from the log provider.</summary>
+    <Extension()> Public Function ProductName(ByVal log As Diagnostics.LogProvider) As String
+        Return ApplicationInfo.ProductName
     End Function
 
     <Extension()> Public Function SourceFieldsDataSet(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
@@ -296,6 +337,10 @@ Public Module ItemImportFormNames
     ' --- 013 ItemSource ---
     <Extension()> Public Sub RemoveFile(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As Object, ByVal location As Object)
         items.DeleteRow(CStr(itemId), CStr(location))
+    End Sub
+
+    <Extension()> Public Sub RemoveQueryResultset(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String)
+        items.DeleteRow(itemId, location)
     End Sub
 
     <Extension()> Public Sub RemoveRowForFileSystem(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String)
@@ -334,6 +379,11 @@ Public Module ItemImportFormNames
     End Function
 
     ''' <summary>The key of the work the status dialog runs (027's usynL.ProgressEventArgs: its process name).</summary>
+    ''' <summary>The key of the page the paged view asks for (its Next/Back).</summary>
+    <Extension()> Public Function ButtonPressed(ByVal e As usynL.ActionEventArgs) As String
+        Return e.GetStatusKey()
+    End Function
+
     <Extension()> Public Function GetProcessUniqueIdentifier(ByVal e As usynL.ProgressEventArgs) As String
         Return e.ProcessName
     End Function
@@ -385,28 +435,6 @@ Namespace __nb8ba5f829a2381c1265c2bf9
 
 End Namespace
 
-Namespace ItemImport
-
-    ''' <summary>The credentials the trial search runs with (the items editor's signed-in user).</summary>
-    Public NotInheritable Class SearchForm
-
-        Private Sub New()
-        End Sub
-
-        Public Shared Property Credentials As ICredentials
-
-        Public Shared Property SearchCredentials As ICredentials
-            Get
-                Return Credentials
-            End Get
-            Set(ByVal value As ICredentials)
-                Credentials = value
-            End Set
-        End Property
-
-    End Class
-
-End Namespace
 
 Namespace ConfigHelpers
 
@@ -738,6 +766,65 @@ Namespace SettingsStorage
 
         Public Shared Sub SerializeToXmlFile(ByVal settings As T, ByVal filePath As String)
             SaveToXml(settings, filePath)
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The key of the work the user cancelled.</summary>
+    Public Class LoadRequestEventArgs
+        Inherits EventArgs
+
+        Public Sub New(ByVal key As String)
+            Me.Key = key
+        End Sub
+
+        Public ReadOnly Property Key As String
+
+    End Class
+
+    ''' <summary>The status reporter under the paged view's names (PagedExportForm): its work and cancel events, abort button, messages.</summary>
+    Partial Public Class ProcessStatusReporter
+
+        Public Event WorkPerformed(ByVal sender As Object, ByVal e As ActionEventArgs)
+        Public Event UserCancelled(ByVal sender As Object, ByVal e As LoadRequestEventArgs)
+
+        ''' <summary>Shows the status dialog over the owner and raises WorkPerformed with the key on its worker.</summary>
+        Public Overloads Sub UpdateStatus(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Public Sub EnableAbort(ByVal enabled As Boolean)
+            CancelEnabled = enabled
+        End Sub
+
+        Public Sub ShowAbortButton(ByVal visible As Boolean)
+            CancelEnabled = visible
+        End Sub
+
+        Public Sub AddMessage(ByVal statusText As String, ByVal percentage As Integer)
+            UpdateStatus(statusText, percentage)
+        End Sub
+
+        Public Function GetParent() As Form
+            Return Dialog
+        End Function
+
+        Public ReadOnly Property IsWorkCanceled As Boolean
+            Get
+                Return IsCancelRequested
+            End Get
+        End Property
+
+        Private Sub OnWorkPerformed(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent WorkPerformed(sender, New ActionEventArgs(e.Key))
+        End Sub
+
+        Private Sub OnWorkFinished(ByVal sender As Object, ByVal e As FinishedEventArgs) Handles Me.Finished
+            If IsCancelRequested Then RaiseEvent UserCancelled(sender, New LoadRequestEventArgs(e.Key))
         End Sub
 
     End Class
