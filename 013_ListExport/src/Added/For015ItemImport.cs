@@ -1,6 +1,5 @@
 // The source site's members that 015's items editor (ItemImport.ItemImportForm) reads and writes back with the
-// task and the model does not hold: the user name of a SAML sign-in and the favorite the site was chosen from; and the
-// browser sign-in flag the source site page sets.
+// task and the model does not hold: the user name of a SAML sign-in and the favorite the site was chosen from.
 namespace Pelvera.SPListX.Exporting.Model
 {
     public partial class SiteDetails
@@ -10,8 +9,5 @@ namespace Pelvera.SPListX.Exporting.Model
 
         /// <summary>The favorite the source site was chosen from.</summary>
         public string FavoriteName = "";
-
-        /// <summary>Whether the online site was found signed in through the browser (015's source site page sets it).</summary>
-        public bool msOnPortelLoad;
     }
 }

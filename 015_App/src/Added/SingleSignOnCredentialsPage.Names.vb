@@ -1,96 +1,86 @@
-' The single sign-on credentials page's (MetadataExportPages.SingleSignOnCredentialsPage) names that no file holds: the
-' stored logon profiles and the account split under its names (016's profile store), its log category, and its page
-' members (help link, where its settings are kept, its message caption, the state change its edits report).
-Imports System.Net
-
+' What the single sign-on credentials page (MetadataExportPages/SingleSignOnCredentialsPage) names and no file holds:
+' its logger (AppServices.GetLogger = the program's LogManager), the account helper (AppPaths' domain/user split), the
+' profile manager under the search namespace (ItemImport.ProfileManagerForm, the first commit's profile manager), its
+' designer's help topic and settings store, and its texts (missing string-table members, each returns its own name).
 Namespace MetadataExportPages
 
     Partial Public Class SingleSignOnCredentialsPage
 
-        ''' <summary>The page's help topic as its designer stores it.</summary>
-        Public Property HelpLink As String
+        Private Shared ReadOnly MessageDisplay As String = NameOf(MessageDisplay)
 
-        ''' <summary>Where the page's settings are kept, as its designer sets it.</summary>
-        Public Property StorageLocation As Pelvera.Management.SettingsStorageLocation
+        ''' <summary>The page's help topic (the designer sets it; the help link opens it).</summary>
+        Public Property HelpLink As String = String.Empty
 
-        Private ReadOnly Property MessageDisplay As String
-            Get
-                Return ApplicationInfo.ProductName
-            End Get
-        End Property
+        ''' <summary>Where the page's settings are kept, as the designer sets it (nothing reads it).</summary>
+        Public Property StorageLocation As Global.Pelvera.Management.SettingsStorageLocation
 
-        ''' <summary>The page's state changed: its buttons are read again (usynL.WizardPageBase.NotifyStateChanged).</summary>
-        Private Sub StateChanged()
-            NotifyStateChanged()
-        End Sub
-
-        ''' <summary>The program the help link opens with (the sibling credential pages' link program).</summary>
+        ''' <summary>The program that opens the help topic (as the sibling pages' links).</summary>
         Private Function GetHelpLinkFileName() As String
-            Return Pelvera.SPListX.Shared.SiteCredentialsText.KnowledgeBaseArticleLinkText
+            Return "explorer.exe"
         End Function
 
+    End Class
+
+    Friend NotInheritable Class AppServices
+        Private Sub New()
+        End Sub
+        Public Shared Function GetLogger() As Pelvera.Windows.Application.Logging.IErrorLogWriter
+            Return Logging.LogManager.GetLogger()
+        End Function
+    End Class
+
+    Friend NotInheritable Class AccountHelper
+        Private Sub New()
+        End Sub
+        ''' <summary>Splits "domain\user" or "user@domain" into the user and the domain.</summary>
+        Public Shared Sub ProvideValuesForUserCredentials(ByVal profileName As String, ByRef userName As String, ByRef domainName As String)
+            AppEnvironment.AppPaths.GetUserDomain(profileName, userName, domainName)
+        End Sub
+        Public Shared Sub SetFormatedUserInfo(ByVal profileName As String, ByRef userName As String, ByRef domainName As String)
+            ProvideValuesForUserCredentials(profileName, userName, domainName)
+        End Sub
+        ''' <summary>The folder the favorites are kept in (AppPaths.GetWorkingDirectory).</summary>
+        Public Shared Function GetDataDirectoryPath() As String
+            Return AppEnvironment.AppPaths.GetWorkingDirectory()
+        End Function
+        Public Shared Function GetPipeName() As String
+            Return AppEnvironment.AppPaths.GetPipeName()
+        End Function
+        ''' <summary>The folder of the program's help: the first commit names none, so it is empty.</summary>
+        Public Shared Function GetHelpFilePath() As String
+            Return String.Empty
+        End Function
+        Public Shared Function GetApplicationPath() As String
+            Return GetHelpFilePath()
+        End Function
+    End Class
+
+End Namespace
+
+Namespace SharePointSearch
+
+    ''' <summary>The profile manager the single sign-on credentials page opens: the first commit's (ItemImport).</summary>
+    Public Class ProfileManagerForm
+        Inherits ItemImport.ProfileManagerForm
+    End Class
+
+End Namespace
+
+Namespace Pelvera.SPListX
+
+    Friend NotInheritable Class SPListXSettings
+        Private Sub New()
+        End Sub
+        Public Shared ReadOnly Property TraceCategory As String = NameOf(TraceCategory)
     End Class
 
 End Namespace
 
 Namespace Pelvera.Management
 
-    ''' <summary>Where a page's settings are kept (the single sign-on page's designer names the database).</summary>
+    ''' <summary>Where a page's settings are kept.</summary>
     Public Enum SettingsStorageLocation
         Database
     End Enum
-
-End Namespace
-
-Namespace Pelvera.SPListX
-
-    ''' <summary>The log category of the list exporter's credential pages (a placeholder that returns its own name).</summary>
-    Friend NotInheritable Class SPListXSettings
-
-        Private Sub New()
-        End Sub
-
-        Friend Shared ReadOnly Property TraceCategory As String = NameOf(TraceCategory)
-
-    End Class
-
-End Namespace
-
-Namespace AppEnvironment
-
-    ''' <summary>The stored logon profiles and the account split under the single sign-on page's names.</summary>
-    Partial Public Class CredentialHelper
-
-        Public Shared Function CredentialExists(ByVal profileName As String) As Boolean
-            Return IsProfileExists(profileName)
-        End Function
-
-        Public Shared Function AddCredential(ByVal profileName As String, ByVal password As String) As Boolean
-            Return AddProfile(profileName, password)
-        End Function
-
-        Public Shared Function AddCredentialPassword(ByVal profileName As String, ByVal password As String) As Boolean
-            Return UpdateProfile(profileName, password)
-        End Function
-
-        Public Shared Function GetCredential(ByVal profileName As String) As ICredentials
-            Return GetNetworkCredential(profileName)
-        End Function
-
-        Public Shared Function GetCredentialUserNames(ByVal sortAsListed As Boolean) As String()
-            Return GetProfiles(sortAsListed)
-        End Function
-
-        ''' <summary>The user and domain of a domain\user account (016 ProfileManagerBase.SplitUserAndDomain).</summary>
-        Public Shared Sub ProvideValuesForUserCredentials(ByVal account As String, ByRef userName As String, ByRef domainName As String)
-            SplitUserAndDomain(account, userName, domainName)
-        End Sub
-
-        ''' <summary>The folder of the program's help (the program's folder).</summary>
-        Public Shared Function GetHelpFilePath() As String
-            Return AppDomain.CurrentDomain.BaseDirectory
-        End Function
-
-    End Class
 
 End Namespace

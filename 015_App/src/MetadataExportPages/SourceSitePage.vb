@@ -3,11 +3,6 @@ Imports Pelvera.SPListX.Exporting.Model
 
 Imports Io = System.IO
 Imports System.ServiceModel
-Imports ProfileStore = AppEnvironment.CredentialHelper
-Imports AccountHelper = AppEnvironment.CredentialHelper
-Imports AppServices = Logging.LogProvider
-Imports SharePointException = SiteManagement.SharePointException
-Imports ISharePointStatusService = SiteAccess.IRemoteService
 
 Namespace MetadataExportPages
 ''' <summary>
@@ -102,7 +97,7 @@ Public Class SourceSitePage
 
     Public Overrides Sub Load()
         Try
-            currentTaskSettings = CType(Navigator, ActivityReports.ExportNavigator).TaskSettings
+            currentTaskSettings = CType(Navigator, IExportTaskContext).TaskSettings
             provider = currentTaskSettings.SourceSite.Provider
             isMSOnline = False
 
@@ -317,7 +312,7 @@ Public Class SourceSitePage
                 saveFavorites()
             End If
 
-            CType(Navigator, ActivityReports.ExportNavigator).Web = siteWeb
+            CType(Navigator, IExportTaskContext).Web = siteWeb
         Catch ex As Exception
             AppServices.GetLogger().WriteToLog(ResourceStrings.ValidateUrlLogSource(), ResourceStrings.SaveAuthenticationLogMessage(), ex.Message)
         Finally
@@ -455,7 +450,7 @@ Public Class SourceSitePage
         updateAuthBasicFormView()
 
         Dim selectedProfile As String
-        Dim m As ItemImport.ProfileManagerForm = New ItemImport.ProfileManagerForm()
+        Dim m As SharePointSearch.ProfileManagerForm = New SharePointSearch.ProfileManagerForm()
         m.ShowDialog(Me)
 
         selectedProfile = ProfileList.Text

@@ -155,6 +155,8 @@ Namespace Pelvera.SharePoint.Remoting.Search
         SharePointSearch = StandardSearch
         SharePoint = StandardSearch
         [Default] = FASTSearch
+        ' 027's SelectItemsDialog designer sets its destination tree so: the standard search service.
+        Search = StandardSearch
     End Enum
 
     Public Enum QueryType
