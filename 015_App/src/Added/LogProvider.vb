@@ -15,11 +15,6 @@ Namespace Logging
             Return Diagnostics.LogProvider.eWkNW()
         End Function
 
-        ''' <summary>The same under the single sign-on page's name.</summary>
-        Public Shared Function GetLogger() As Diagnostics.LogProvider
-            Return GetInstance()
-        End Function
-
         ''' <summary>The same under the batch page's name.</summary>
         Public Shared ReadOnly Property Instance As Diagnostics.LogProvider
             Get
