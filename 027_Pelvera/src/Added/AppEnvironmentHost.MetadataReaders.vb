@@ -60,6 +60,20 @@ Namespace AppEnvironmentHost
             Pelvera.DMS.GridView.LockWindowUpdate(handle)
         End Sub
 
+        ''' <summary>The same painting lock, as ReimportContentDialog names it around its filling.</summary>
+        Public Shared Sub SetTargetHandle(ByVal handle As IntPtr)
+            Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Sub
+
+        ''' <summary>Locks the grid while rows are loaded (EndItemLoading releases it).</summary>
+        Public Shared Sub BeginItemLoading(ByVal grid As DataGridView)
+            Pelvera.DMS.GridView.BeginUpdate(grid)
+        End Sub
+
+        Public Shared Sub EndItemLoading(ByVal grid As DataGridView)
+            Pelvera.DMS.GridView.EndUpdate(grid)
+        End Sub
+
         ''' <summary>Keeps the filled widths, widens narrow columns and unlocks painting (020's DataGridHelper).</summary>
         Public Shared Sub AutoSizeColumns(ByVal grid As DataGridView)
             DataGridHelper.AutoSizeColumns(grid)

@@ -5,6 +5,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 		NotSpecified = -1,
 		Incomplete,
 		Complete,
-		Terminated
+		Terminated,
+		// The names 027's other-version move dialog (MoveFilesForm) reads the result by: documents moved (the move
+		// completed) or not.
+		DocumentsWereMoved = Complete,
+		NoDocumentsWereMoved = Incomplete
 	}
 }
