@@ -8,7 +8,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.SharePoint.Remoting.UI
 Imports Pelvera.SPListX.Exporting.Model
 
-Public Module ItemImportFormNames
+Friend Module ItemImportFormNames
 
     ' --- 032 SPTreeNode ---
     <Extension()> Public Function NodeType(ByVal node As SPTreeNode) As SPTreeNodeType
@@ -23,9 +23,17 @@ Public Module ItemImportFormNames
         Return node.AbsoluteUrl
     End Function
 
+    <Extension()> Public Function NodeUrl(ByVal node As SPTreeNode) As String
+        Return node.AbsoluteUrl
+    End Function
+
     ' --- 032 SPWeb: the connected site ---
     <Extension()> Public Function GetSiteUrl(ByVal web As SPWeb) As String
         Return web.Url
+    End Function
+
+    <Extension()> Public Function WebId(ByVal web As SPWeb) As Guid
+        Return web.ID
     End Function
 
     <Extension()> Public Function SiteUrl(ByVal web As SPWeb) As String
@@ -80,9 +88,8 @@ Public Module ItemImportFormNames
         query.StartAt = Math.Max(pageNumber - 1, 0) * query.RowLimit + 1
     End Sub
 
-    ''' <summary>The task's result type (032 UI enum) as the query's (032 Search enum): the same members in the same order.</summary>
-    <Extension()> Public Sub SetResultType(ByVal query As Search.Query, ByVal resultType As UI.SearchResultType)
-        query.ResultType = CType(CInt(resultType), Search.SearchResultType)
+    <Extension()> Public Sub SetResultType(ByVal query As Search.Query, ByVal resultType As Search.SearchResultType)
+        query.ResultType = resultType
     End Sub
 
     <Extension()> Public Sub SetIncludeRelevantResults(ByVal query As Search.Query, ByVal include As Boolean)
@@ -150,6 +157,11 @@ Public Module ItemImportFormNames
         Return manager.Soap
     End Function
 
+    ''' <summary>The search address dialog's connection (HttpRequestManager.Connect with its status reporter).</summary>
+    <Extension()> Public Function ConnectToSPSite(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProcessStatusReporter) As SPWeb
+        Return manager.Connect(url, fileUrl)
+    End Function
+
     ''' <summary>Connects with the items editor's status reporter (its own messages show; the connection reports none).</summary>
     <Extension()> Public Function Connect(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProcessStatusReporter) As SPWeb
         Return manager.Connect(url, fileUrl)
@@ -196,6 +208,52 @@ Public Module ItemImportFormNames
         Return field.Hidden
     End Function
 
+    ' --- 032 search rule items as the search rule page reads them ---
+    <Extension()> Public Function PropertyType(ByVal condition As SubRuleInfo) As String
+        Return condition.Type
+    End Function
+
+    <Extension()> Public Function GetSearchParams(ByVal dialog As SearchTunerDialog) As SearchRules
+        Return dialog.SearchRules
+    End Function
+
+    ' --- a search result (032 SearchRequestResult) as the trial search's collector reads it ---
+    <Extension()> Public Function GetSearchResult(ByVal result As Search.SearchRequestResult) As Search.SearchRequestResult
+        Return result
+    End Function
+
+    ''' <summary>Where the result is: its address.</summary>
+    <Extension()> Public Function GetLocationUrls(ByVal result As Search.SearchRequestResult) As String
+        Return result.Path
+    End Function
+
+    ''' <summary>032's results carry no multi-valued fields: none.</summary>
+    <Extension()> Public Function GetMultipleValuefields(ByVal result As Search.SearchRequestResult) As String()
+        Return New String() {}
+    End Function
+
+    <Extension()> Public Function GetSearchCountInServer(ByVal result As Search.SearchRequestResult) As Long
+        Return result.ItemCount
+    End Function
+
+    ' --- 015 status reporter as the trial search's collector calls it ---
+    <Extension()> Public Function IsSearchWaitCancel(ByVal reporter As usynL.ProcessStatusReporter) As Boolean
+        Return reporter.IsCancelRequested
+    End Function
+
+    <Extension()> Public Sub Reset(ByVal reporter As usynL.ProcessStatusReporter)
+        reporter.ResetCancel()
+    End Sub
+
+    ' --- 032 search rules as the advanced search rule page names them (013's SearchRuleSettings version) ---
+    <Extension()> Public Function SearchRules(ByVal settings As SearchRules) As List(Of Rules)
+        Return settings.Rules
+    End Function
+
+    <Extension()> Public Function [Operator](ByVal subRule As SubRules) As String
+        Return subRule.RuleOperator
+    End Function
+
     ' --- 013 TaskSettings: the task's type and its tables of items to export ---
     <Extension()> Public Function GetObjectType(ByVal task As TaskSettings) As String
         Return task.GetExportMode()
@@ -212,6 +270,43 @@ Public Module ItemImportFormNames
     ''' <summary>The task's items to export (013 TaskSettings.ExportItems).</summary>
     <Extension()> Public Function ContentSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
         Return task.ExportItems
+    End Function
+
+    ''' <summary>The search export page's name for the task's items to export.</summary>
+    <Extension()> Public Function GetContent(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function GetSharePointSettings(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    ''' <summary>The reader of the task's items sheet (013 ItemSource: pages of rows, the batch file's too).</summary>
+    <Extension()> Public Function GetPagewiseReader(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    ''' <summary>Opens the batch file's sheet and counts its rows (ItemSource.Open).</summary>
+    <Extension()> Public Function InitializeBatchInfo(ByVal items As App.ExportFilters.ItemSource, ByVal fileName As String, ByVal sheetName As String, ByRef rowCount As Long) As Boolean
+        Return items.Open(fileName, sheetName, rowCount)
+    End Function
+
+    ' The older batch page's names for the task's items and their reader.
+    <Extension()> Public Function lqsFS(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function BatchRecords(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
+        Return task.ExportItems
+    End Function
+
+    <Extension()> Public Function ReadBatchPayload(ByVal items As App.ExportFilters.ItemSource, ByVal fileName As String, ByVal sheetName As String, ByRef rowCount As Long) As Boolean
+        Return items.Open(fileName, sheetName, rowCount)
+    End Function
+
+    ''' <summary>The program's name, under the name the older batch page reads it from the log provider.</summary>
+    <Extension()> Public Function ProductName(ByVal log As Diagnostics.LogProvider) As String
+        Return ApplicationInfo.ProductName
     End Function
 
     <Extension()> Public Function SourceFieldsDataSet(ByVal task As TaskSettings) As App.ExportFilters.ItemSource
@@ -242,6 +337,14 @@ Public Module ItemImportFormNames
     ' --- 013 ItemSource ---
     <Extension()> Public Sub RemoveFile(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As Object, ByVal location As Object)
         items.DeleteRow(CStr(itemId), CStr(location))
+    End Sub
+
+    <Extension()> Public Sub RemoveQueryResultset(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String)
+        items.DeleteRow(itemId, location)
+    End Sub
+
+    <Extension()> Public Sub RemoveRowForFileSystem(ByVal items As App.ExportFilters.ItemSource, ByVal itemId As String, ByVal location As String)
+        items.DeleteRow(itemId, location)
     End Sub
 
     ''' <summary>Gives the item a new export location (the editor's change-location).</summary>
@@ -275,6 +378,16 @@ Public Module ItemImportFormNames
         Return e.GetStatusKey()
     End Function
 
+    ''' <summary>The key of the work the status dialog runs (027's usynL.ProgressEventArgs: its process name).</summary>
+    ''' <summary>The key of the page the paged view asks for (its Next/Back).</summary>
+    <Extension()> Public Function ButtonPressed(ByVal e As usynL.ActionEventArgs) As String
+        Return e.GetStatusKey()
+    End Function
+
+    <Extension()> Public Function GetProcessUniqueIdentifier(ByVal e As usynL.ProgressEventArgs) As String
+        Return e.ProcessName
+    End Function
+
 End Module
 
 ''' <summary>The address of the web that holds a page (032 SPSite.GetWebUrl).</summary>
@@ -299,6 +412,11 @@ Public NotInheritable Class AppConfiguration
         Return ApplicationInfo.ProductName
     End Function
 
+    ''' <summary>What the search address dialog hands to the request manager in the same place (the program's name).</summary>
+    Public Shared Function GetCurrentSTSCredentials() As String
+        Return GetApplicationName()
+    End Function
+
 End Class
 
 Namespace __nb8ba5f829a2381c1265c2bf9
@@ -317,28 +435,6 @@ Namespace __nb8ba5f829a2381c1265c2bf9
 
 End Namespace
 
-Namespace ItemImport
-
-    ''' <summary>The credentials the trial search runs with (the items editor's signed-in user).</summary>
-    Public NotInheritable Class SearchForm
-
-        Private Sub New()
-        End Sub
-
-        Public Shared Property Credentials As ICredentials
-
-        Public Shared Property SearchCredentials As ICredentials
-            Get
-                Return Credentials
-            End Get
-            Set(ByVal value As ICredentials)
-                Credentials = value
-            End Set
-        End Property
-
-    End Class
-
-End Namespace
 
 Namespace ConfigHelpers
 
@@ -404,6 +500,19 @@ Namespace ConfigHelpers
 
         Public Shared Function GetCurrentNetworkCredential() As NetworkCredential
             Return CredentialCache.DefaultNetworkCredentials
+        End Function
+
+        ' The search address dialog's names for the same.
+        Public Shared Function IsExistDomainUserName(ByVal userName As String) As Boolean
+            Return IsTrialUserAdded(userName)
+        End Function
+
+        Public Shared Function GetCurrentCredentialUserString() As String
+            Return GetEncryptedCurrentSignedInUserName()
+        End Function
+
+        Public Shared Function GetCurrentCredential() As NetworkCredential
+            Return GetCurrentNetworkCredential()
         End Function
 
     End Class
@@ -540,6 +649,183 @@ Namespace ActivityReports
 
         ''' <summary>The field whose value tags the item's folders (kept as the page gives it).</summary>
         Public Property FolderTag As String
+
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The status updater under the search export page's names (its work event, title, running bar, parent).</summary>
+    Partial Public Class StatusUpdater
+
+        Public Event StatusUpdateCanceled(ByVal sender As Object, ByVal e As ProgressEventArgs)
+
+        Public Sub SetTitle(ByVal statusText As String)
+            UpdateStatus(statusText)
+        End Sub
+
+        Public WriteOnly Property ReportIndeterminedProgress As Boolean
+            Set(ByVal value As Boolean)
+                ProgressMarquee = value
+            End Set
+        End Property
+
+        ''' <summary>Shows the status dialog over the owner and raises StatusUpdateCanceled with the key on its worker.</summary>
+        Public Sub AddOrRemove(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        ''' <summary>The status dialog, the owner of the messages shown while it runs.</summary>
+        Public Function GetParentWin32Win32Handle() As IWin32Window
+            Return Dialog
+        End Function
+
+        Private Sub OnAddOrRemove(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent StatusUpdateCanceled(sender, New ProgressEventArgs(e.Key, e.Argument))
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The status reporter under the search address dialog's names (its work event, busy flag, text, progress area).</summary>
+    Partial Public Class ProcessStatusReporter
+
+        Public Event DoSomeProcess(ByVal sender As Object, ByVal e As ActionEventArgs)
+
+        Public WriteOnly Property DatasInProcess As Boolean
+            Set(ByVal value As Boolean)
+                ProgressMarquee = value
+            End Set
+        End Property
+
+        Public WriteOnly Property ProcessText As String
+            Set(ByVal value As String)
+                UpdateStatus(value)
+            End Set
+        End Property
+
+        Public WriteOnly Property ProgressAreaVisible As Boolean
+            Set(ByVal value As Boolean)
+                ProgressVisible = value
+            End Set
+        End Property
+
+        Public Sub PerformTask(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Private Sub OnPerformTask(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent DoSomeProcess(sender, New ActionEventArgs(e.Key))
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace ItemImport
+
+    Partial Public Class SearchUrlForm
+
+        ''' <summary>The site connector and the connected web of the search address dialog.</summary>
+        Private oProvider As ITreeViewEventHandler
+        Private PSearchcriteria As Pelvera.SharePoint.Remoting.SPWeb
+
+    End Class
+
+End Namespace
+
+Namespace AppEnvironment
+
+    ''' <summary>The search export page's folders: its data folder (where the favorites are kept) and the program's folder.</summary>
+    Partial Public Class AppPaths
+
+        Public Shared Function DataPath() As String
+            Return ConfigHelpers.AppDataPaths.GetLocalStoragePath()
+        End Function
+
+        Public Shared Function InstallPath() As String
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace SettingsStorage
+
+    ''' <summary>The search export page's names for the XML settings store.</summary>
+    Partial Public Class SettingsFileStore(Of T As Class)
+
+        Public Shared Function DeserializeFromXmlFile(ByVal filePath As String) As T
+            Return LoadFromXml(filePath)
+        End Function
+
+        Public Shared Sub SerializeToXmlFile(ByVal settings As T, ByVal filePath As String)
+            SaveToXml(settings, filePath)
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    ''' <summary>The key of the work the user cancelled.</summary>
+    Public Class LoadRequestEventArgs
+        Inherits EventArgs
+
+        Public Sub New(ByVal key As String)
+            Me.Key = key
+        End Sub
+
+        Public ReadOnly Property Key As String
+
+    End Class
+
+    ''' <summary>The status reporter under the paged view's names (PagedExportForm): its work and cancel events, abort button, messages.</summary>
+    Partial Public Class ProcessStatusReporter
+
+        Public Event WorkPerformed(ByVal sender As Object, ByVal e As ActionEventArgs)
+        Public Event UserCancelled(ByVal sender As Object, ByVal e As LoadRequestEventArgs)
+
+        ''' <summary>Shows the status dialog over the owner and raises WorkPerformed with the key on its worker.</summary>
+        Public Overloads Sub UpdateStatus(ByVal owner As Object, ByVal key As String, ByVal argument As Object)
+            Run(owner, key, argument)
+        End Sub
+
+        Public Sub EnableAbort(ByVal enabled As Boolean)
+            CancelEnabled = enabled
+        End Sub
+
+        Public Sub ShowAbortButton(ByVal visible As Boolean)
+            CancelEnabled = visible
+        End Sub
+
+        Public Sub AddMessage(ByVal statusText As String, ByVal percentage As Integer)
+            UpdateStatus(statusText, percentage)
+        End Sub
+
+        Public Function GetParent() As Form
+            Return Dialog
+        End Function
+
+        Public ReadOnly Property IsWorkCanceled As Boolean
+            Get
+                Return IsCancelRequested
+            End Get
+        End Property
+
+        Private Sub OnWorkPerformed(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent WorkPerformed(sender, New ActionEventArgs(e.Key))
+        End Sub
+
+        Private Sub OnWorkFinished(ByVal sender As Object, ByVal e As FinishedEventArgs) Handles Me.Finished
+            If IsCancelRequested Then RaiseEvent UserCancelled(sender, New LoadRequestEventArgs(e.Key))
+        End Sub
 
     End Class
 
