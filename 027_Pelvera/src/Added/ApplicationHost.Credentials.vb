@@ -63,16 +63,3 @@ Namespace Dialogs
     End Class
 
 End Namespace
-
-Namespace Pelvera.Dockit.UIManagement.Dialogs
-
-    ''' <summary>
-    ''' The credential profiles' manager as LoadFromDCDialog, TaskSettingsPage and PermissionOptionsPage name it (this
-    ''' namespace is imported by all three): 039's ProfileManagerDialog, built in this project, whose UserName the task
-    ''' settings page reads back (Friend: 039, which imports this namespace, has its own).
-    ''' </summary>
-    Friend Class ProfileManagerDialog
-        Inherits Global.Pelvera.XPlica.UIManagement.Dialogs.ProfileManagerDialog
-    End Class
-
-End Namespace
