@@ -1,0 +1,18 @@
+// The template store under the names 022's mapping name dialog (App/CredentialPrompts/MappingDestinationDialog) calls,
+// names of its version that only that version's build gave meaning: the saved template of that name (LoadTemplate) and
+// whether one is saved (TemplateExists), as its twin SaveAsNewTemplete reads them.
+namespace Pelvera.DocKIT.Controls
+{
+    public partial class MappingSettings
+    {
+        public static MappingSettings __n7c6805c69d6f2747d1d935f8(string templateName)
+        {
+            return LoadTemplate(templateName);
+        }
+
+        public static bool __nd39fa7d206e9ddfb1a64164c(string templateName)
+        {
+            return TemplateExists(templateName);
+        }
+    }
+}
