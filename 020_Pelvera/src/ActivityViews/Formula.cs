@@ -26,7 +26,7 @@ namespace ActivityViews
     /// punctuation mark is its own token. For example, "=IF(1" gives "=" at 0, "I" at 1, "F" at 2,
     /// "(" at 3 and "1" at 4.
     /// </summary>
-    public class FormulaLexer
+    public partial class FormulaLexer
     {
         static System.Drawing.Color highlightColor = System.Drawing.Color.Blue;
 

@@ -8,7 +8,7 @@ namespace ActivityViews
     /// Text plus its start position and token type. The parameterless constructor leaves Text null
     /// and Index 0.
     /// </summary>
-    public class TextToken
+    public partial class TextToken
     {
         public TextToken()
         {
