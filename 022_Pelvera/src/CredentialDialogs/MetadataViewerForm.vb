@@ -12,7 +12,7 @@ Namespace CredentialDialogs
 ''' </summary>
 Public Class MetadataViewerForm
     Private Const PageSize As Integer = 1000
-    Private _dataFilePageReader As DataFileReading.PagedFileReader
+    Private _dataFilePageReader As Pelvera.DocKIT.AllList.Updating.Model.IDataFilePageable
 
     Private WithEvents processStatusUpdater As ProcessStatusUpdater = New ProcessStatusUpdater(True, ProcessStartThreadUsage.BackgroundThread)
     Private _dataTable As DataTable
@@ -21,11 +21,11 @@ Public Class MetadataViewerForm
     Private _updateItemsMode As Boolean = False
     Private _isUpdateMode As Boolean = False
 
-    Public Property DataFilePageReader() As DataFileReading.PagedFileReader
+    Public Property DataFilePageReader() As Pelvera.DocKIT.AllList.Updating.Model.IDataFilePageable
         Get
             Return Me._dataFilePageReader
         End Get
-        Set(ByVal value As DataFileReading.PagedFileReader)
+        Set(ByVal value As Pelvera.DocKIT.AllList.Updating.Model.IDataFilePageable)
             Me._dataFilePageReader = value
         End Set
     End Property
