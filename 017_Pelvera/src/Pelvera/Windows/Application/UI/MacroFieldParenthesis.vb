@@ -50,8 +50,9 @@ Namespace Pelvera.Windows.Application.UI
         AllThreads
         ' 027's ShareSelectionForm scans the shares on one.
         SingleThreadUsage
-        ' 022's multi-line values dialog names this one (a new thread).
+        ' 022's multi-line values dialog and task activity window name these (a new thread).
         IfApplicationIsClosed
+        WorkerThread
         ' 039's item options page: a new thread, like every value but ReuseExistingThreadAlways.
         UseSeparateThread = CreateNewThreadEverytime
         ' 027's SourceBrowserForm runs its folder scans as a long process on a thread of their own.

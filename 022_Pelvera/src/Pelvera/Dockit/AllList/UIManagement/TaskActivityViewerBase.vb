@@ -1,12 +1,14 @@
 ' The base of the task result viewers (missing from the first commit), written from its callers: this part's
 ' UpdateTaskActivityViewer and 027's TaskActivityViewer derive from it (Pelvera.DMS.Controls), and 039's
 ' ActivityLogViewerDialog is the host that hands in its progress updater and asks a viewer to initialize, load
-' and save its pages.
+' and save its pages; this part's CredentialDialogs.TaskActivityForm is another version of that host (through
+' CredentialHelpers.IViewerController).
 Imports Pelvera.Windows.Application.UI
 
 Namespace Pelvera.DMS.Controls
 
     Public Class TaskActivityViewerBase
+        Implements CredentialHelpers.IViewerController
 
         ''' <summary>The source name under which the viewers write to the error log.</summary>
         Protected Shared ReadOnly myAssemblyName As String = GetType(TaskActivityViewerBase).Assembly.GetName().Name
@@ -29,6 +31,15 @@ Namespace Pelvera.DMS.Controls
         Public Property CanSerialize As Boolean
         Public Property CanOpenLogFolder As Boolean
 
+        ''' <summary>CanSerialize and CanOpenLogFolder as the task activity window asks them.</summary>
+        Public Function HasSerializeSupport() As Boolean Implements CredentialHelpers.IViewerController.HasSerializeSupport
+            Return CanSerialize
+        End Function
+
+        Public Function HasActivityOpenLogFolderSupport() As Boolean Implements CredentialHelpers.IViewerController.HasActivityOpenLogFolderSupport
+            Return CanOpenLogFolder
+        End Function
+
         Public Property TaskActivityPages As List(Of IActivityPageView)
             Get
                 Return _taskActivityPages
@@ -38,7 +49,7 @@ Namespace Pelvera.DMS.Controls
             End Set
         End Property
 
-        Public Sub SetProcessStatusUpdater(ByVal updater As ProcessStatusUpdater)
+        Public Sub SetProcessStatusUpdater(ByVal updater As ProcessStatusUpdater) Implements CredentialHelpers.IViewerController.SetProcessStatusUpdater
             processStatusUpdater = updater
         End Sub
 
@@ -48,7 +59,7 @@ Namespace Pelvera.DMS.Controls
         Public Overridable Sub Load(ByVal pageViewName As String)
         End Sub
 
-        Public Overridable Sub Serialize(ByVal pageViewName As String, ByVal fileName As String)
+        Public Overridable Sub Serialize(ByVal pageViewName As String, ByVal fileName As String) Implements CredentialHelpers.IViewerController.Serialize
         End Sub
 
         Public Overridable Function CancelLoad(ByVal pageViewName As String) As Boolean
@@ -56,7 +67,7 @@ Namespace Pelvera.DMS.Controls
             Return True
         End Function
 
-        Public Sub OpenActivityLogFolder()
+        Public Sub OpenActivityLogFolder() Implements CredentialHelpers.IViewerController.OpenActivityLogFolder
             Process.Start(ActivityLogPath)
         End Sub
 
