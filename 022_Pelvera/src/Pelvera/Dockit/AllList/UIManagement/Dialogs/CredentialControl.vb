@@ -67,7 +67,7 @@ Public Class CredentialControl
                     Return System.Net.CredentialCache.DefaultNetworkCredentials
                 ElseIf (String.Compare(e18Properties.EncryptedPassword, txtPassword.Text, StringComparison.InvariantCultureIgnoreCase) = 0 And ProfileManagerBase.IsProfileExists(ProfileListCombo.Text)) Then
                     Return ProfileManagerBase.GetNetworkCredential(ProfileListCombo.Text)
-                ElseIf (TaskManagerBase.GetUserAndDomainName(ProfileListCombo.Text, UserName, Domain)) Then
+                ElseIf (ProfileManagerBase.SplitUserAndDomain(ProfileListCombo.Text, UserName, Domain)) Then
                     Return New System.Net.NetworkCredential(UserName, Password, Domain)
                 Else
                     ' An account that cannot be parsed is logged and falls back to
