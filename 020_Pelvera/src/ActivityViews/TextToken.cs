@@ -41,5 +41,10 @@ namespace ActivityViews
             get { return type; }
             set { type = value; }
         }
+
+        // Text, Index and Type under the names of 022's formula dialog (ActivityLogExport.FormulaDialog).
+        public string CharText { get { return text; } }
+        public int PositionIndex { get { return index; } }
+        public Pelvera.DocKIT.Controls.TextTokenType TextTokenType { get { return type; } }
     }
 }

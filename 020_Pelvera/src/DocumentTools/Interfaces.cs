@@ -196,5 +196,7 @@ namespace Pelvera.DocKIT.Controls
     }
     public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value,
         // The names 027's FunctionBuilder checks a formula by (one per-character token each, as FormulaLexer gives them).
-        LeftBracket = Open_Bracket, RightBracket = Close_Bracket, Text = Function, Operator = Syntax }
+        LeftBracket = Open_Bracket, RightBracket = Close_Bracket, Text = Function, Operator = Syntax,
+        // The same under the names of 022's formula dialog (ActivityLogExport.FormulaDialog), where 027 has Text and Operator.
+        BracketOpen = Open_Bracket, BracketClose = Close_Bracket, CharText = Function, ColumnText = Syntax }
 }
