@@ -37,9 +37,9 @@ Namespace Contracts
     End Interface
 
     Partial Public NotInheritable Class GridHelper
-        ''' <summary>Locks painting of a window; IntPtr.Zero ends the lock (bFim7Z).</summary>
+        ''' <summary>Locks painting of a window; IntPtr.Zero ends the lock (020's GridView: no user32 off Windows).</summary>
         Public Shared Sub LockWindowUpdate(ByVal handle As IntPtr)
-            bFim7Z(handle)
+            Pelvera.DMS.GridView.LockWindowUpdate(handle)
         End Sub
     End Class
 
