@@ -21,6 +21,8 @@ Namespace App2
         Public Enum MoveOptions
             DontMove = Pelvera.Dockit.Importing.Model.SourceMoveItem.MoveOptions.None
             LeaveFileIfExists = Pelvera.Dockit.Importing.Model.SourceMoveItem.MoveOptions.MoveAllFiles
+            ' MoveFilesPage's default: the same first move option.
+            Create_New_Folder = Pelvera.Dockit.Importing.Model.SourceMoveItem.MoveOptions.MoveAllFiles
         End Enum
     End Class
 

@@ -62,6 +62,8 @@ Namespace Pelvera.Windows.Application.UI
         CreateThread = CreateNewThreadEverytime
         ' 027's metadata viewers read their pages so (a new thread).
         SeparateThread = CreateNewThreadEverytime
+        ' 027's App/Scheduling MoveFilesPage loads its items so (a new thread).
+        WorkerThread = CreateNewThreadEverytime
     End Enum
 
 End Namespace
