@@ -195,10 +195,10 @@ Partial Public Class ItemImportForm
             Me.SourcePathTextBox.ReadOnly = False
 
 
-            If SearchForm.Credentials IsNot Nothing Then
+            If SearchResultsUI.SearchResultForm.Credentials IsNot Nothing Then
                 ' DirectCast throws if the credentials are not a NetworkCredential. The rest of
                 ' the layout is then skipped and the error is logged.
-                Me._credentials = DirectCast(SearchForm.Credentials, NetworkCredential)
+                Me._credentials = DirectCast(SearchResultsUI.SearchResultForm.Credentials, NetworkCredential)
             End If
             ' When no trial-search user is set, it defaults to the Windows domain and user name
             ' joined by a string-table separator. _credentialsLoaded records that this default was
@@ -323,11 +323,11 @@ Partial Public Class ItemImportForm
 
     Private Sub ExpandRootNode(ByVal treeviewInstance As ExportItems.SharePointTreeView)
         If treeviewInstance IsNot Nothing Then
-            Dim siteCollectionNode As ExportItems.SourceTreeNode = Nothing
+            Dim siteCollectionNode As UI.SPTreeNode = Nothing
             Try
-                ' An empty tree throws on Nodes(0), and a root that is not a SourceTreeNode throws
+                ' An empty tree throws on Nodes(0), and a root that is not an SPTreeNode throws
                 ' on the cast. Both are logged, not raised.
-                siteCollectionNode = DirectCast(treeviewInstance.Nodes(0), ExportItems.SourceTreeNode)
+                siteCollectionNode = DirectCast(treeviewInstance.Nodes(0), UI.SPTreeNode)
                 If siteCollectionNode IsNot Nothing Then
                     siteCollectionNode.Expand()
                 End If

@@ -8,9 +8,10 @@ namespace Pelvera.DMS
 	/// <summary>
 	/// Folders and files where the task wizards and engines keep their tasks, histories, templates and
 	/// settings, and the scheduler that runs saved tasks. The data root is the common application data
-	/// folder (Pelvera\DocKIT), or the folder named by the PELVERA_DATA_ROOT environment variable.
+	/// folder (Pelvera\DocKIT), or the folder named by the PELVERA_DATA_ROOT environment variable. Not a static class:
+	/// 027's task settings page creates one (TaskSettingsPage.2.vb).
 	/// </summary>
-	public static class TaskManager
+	public class TaskManager
 	{
 		public const string DEFAULT_TEMPLATE = "Default";
 
@@ -70,6 +71,15 @@ namespace Pelvera.DMS
 		public static bool IsValidFileName(string name)
 		{
 			return !string.IsNullOrWhiteSpace(name) && name.IndexOfAny(Path.GetInvalidFileNameChars()) < 0 && name.IndexOfAny(new[] { '\\', '/', ':', '*', '?', '"', '<', '>', '|' }) < 0;
+		}
+
+		/// <summary>
+		/// Splits an account (DOMAIN\user) into its user and domain names, as 022's credential control asks the task
+		/// manager for them: the profile store's split (ProfileManagerBase.SplitUserAndDomain).
+		/// </summary>
+		public static bool GetUserAndDomainName(string account, ref string userName, ref string domainName)
+		{
+			return ProfileManagerBase.SplitUserAndDomain(account, ref userName, ref domainName);
 		}
 
 		/// <summary>

@@ -118,6 +118,14 @@ namespace Pelvera.DocKIT
             TotalReordCount = table.Rows.Count;
             return table.Columns.Count > 0;
         }
+
+        /// <summary>The same check on the given file and sheet (027's LoadFromFileDialog), which become the fetcher's file.</summary>
+        public static bool IsValidMetadataTable(string metadataFile, string sheetName, bool isMetadataFile)
+        {
+            MetadataFile = metadataFile;
+            MetaddataSheetName = sheetName;
+            return IsValidMetadataTable();
+        }
     }
 }
 
@@ -129,6 +137,25 @@ namespace DocumentTools
         public ITaskWizard Wizard
         {
             get { return Options; }
+        }
+    }
+}
+
+// The formula editor under the names 027's FunctionBuilder calls it by (its designer names the control RTBTextControl).
+namespace ActivityViews
+{
+    public partial class FormulaEditor
+    {
+        /// <summary>PositionCaret: after a bare "=", else inside the last opening bracket.</summary>
+        public void SetCursorPosition()
+        {
+            PositionCaret();
+        }
+
+        /// <summary>InsertFunction: "Name()" at the caret, the caret between the brackets.</summary>
+        public void SetFunctionValue(string functionText)
+        {
+            InsertFunction(functionText);
         }
     }
 }

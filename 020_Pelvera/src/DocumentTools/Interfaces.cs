@@ -33,7 +33,11 @@ namespace Pelvera.DocKIT
     {
         PreviousPage,
         NextPage,
-        FinishWizard
+        FinishWizard,
+        // The names 027's TaskWizardForm navigates by.
+        Back = PreviousPage,
+        Next = NextPage,
+        Finish = FinishWizard
     }
     /// <summary>
     /// Outcome of a run or a settings check; several values describe why a run stopped early.
@@ -190,5 +194,9 @@ namespace Pelvera.DocKIT.Controls
         Overwrite = 10,
         Preserve = 11
     }
-    public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value }
+    public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value,
+        // The names 027's FunctionBuilder checks a formula by (one per-character token each, as FormulaLexer gives them).
+        LeftBracket = Open_Bracket, RightBracket = Close_Bracket, Text = Function, Operator = Syntax,
+        // The names 022's formula dialog (ActivityLogExport/FormulaDialog, FunctionBuilder's twin) reads them by, in the same sense.
+        BracketOpen = Open_Bracket, BracketClose = Close_Bracket, CharText = Function, ColumnText = Syntax }
 }

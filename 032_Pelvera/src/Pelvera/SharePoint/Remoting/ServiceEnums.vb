@@ -147,6 +147,14 @@ Namespace Pelvera.SharePoint.Remoting.Search
         None
         ' The search service 013's list exporter starts with.
         ManagedSearchService
+        ' The names 015's items editor gives the services (SharePoint 2013's FAST-based search, 2010's enterprise
+        ' search, the standard search of Windows/Foundation servers; its default is the enum's first).
+        SharepointServer2013Search = FASTSearch
+        SharepointServer2010Search = EnterpriseSearch
+        WindowsServer2008Search = StandardSearch
+        SharePointSearch = StandardSearch
+        SharePoint = StandardSearch
+        [Default] = FASTSearch
         ' 027's SelectItemsDialog designer sets its destination tree so: the standard search service.
         Search = StandardSearch
     End Enum
@@ -192,6 +200,76 @@ Namespace Pelvera.SharePoint.Remoting.Search
         SiteManagement
         Surveys
         WebPages
+        ' The names 015's search rule page offers (result sources of the newer servers): those with a type above
+        ' under its name, the others values of their own.
+        Crawl = AllResults
+        Document = AllDocuments
+        Word = WordDocuments
+        Excel = ExcelDocuments
+        PowerPoint = PowerPointPresentation
+        Image = Pictures
+        ' 015's items editor names the contacts' results People.
+        People = Contacts
+        Grouped = 35
+        High
+        Sponsored
+        Top
+        Article
+        File
+        Visio
+        OneNote
+        Video
+        Text
+        Json
+        pdf
+        Data
+        xml
+        TIFF
+        Mypage
+        ' 015's advanced search rule page's kinds (searches by a property of the items), values of their own.
+        CustomCondition
+        ContentTypeSearch
+        TitleSearch
+        AddedSearch
+        ModifiedSearch
+        ModificationById
+        SharedWith
+        CheckedOutTo
+        Approval
+        Createdby
+        Modifiedby
+        CheckedoutBy
+        Audience
+        AddedById
+        AllVersionsSearch
+        ReadableString
+        ReadableStringandType
+        Path
+        ContentClassSearch
+        OnlyFileExtension
+        WorkflowInstanceId
+        Rank
+        ' 015's search rule editor's result kinds (all content under its name; the others values of their own).
+        All = AllResults
+        Solution = 73
+        Web
+        DocumentCenter
+        Package
+        Assembly
+        PersonalSite
+        ListItem
+        Generic
+        PageLayout
+        SearchSite
+        SiteDefinition
+        CatalogProduct
+        Resource
+        List
+        WorkspaceTemplate
+        LinkResult
+        PeopleResult
+        UserProfile
+        Folder
     End Enum
 
 End Namespace
@@ -233,16 +311,28 @@ Namespace Pelvera.SharePoint.Remoting.UI
     Public Enum ScopeLevel
         CurrentSiteAndSubSite = 0
         AllContentInIndex
+        ' 015's items editor names the whole index the tenant's.
+        Tenant = AllContentInIndex
+        ' 015's task report: the site's content source (a scope of its own).
+        SiteContentSource = 2
     End Enum
 
     Public Enum SearchEnumerationLevel
         All = 0
         ItemsOnly
+        ' 015's items editor: the child sites are enumerated (All), or none of the structure (the current folder's items).
+        AllChildSites = All
+        AllResults = All
+        None = ItemsOnly
+        CurrentFolder = ItemsOnly
     End Enum
 
     Public Enum PropertyComeFrom
         SharePointSystemFields = 0
         UserDefinedFields
+        ' 015's search rule page: a column of the task's metadata file, and a SharePoint property (a system field).
+        MetadataColumn
+        SharePointProperty = SharePointSystemFields
     End Enum
 
     Public Enum FieldComeFrom

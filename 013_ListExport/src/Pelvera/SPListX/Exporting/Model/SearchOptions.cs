@@ -27,7 +27,15 @@ namespace Pelvera.SPListX.Exporting.Model
             FileContents = BrowseMode,
 
             // The engine ListExporter's search by a site query (its batch settings decide the file names).
-            SPSiteSyntax
+            SPSiteSyntax,
+            // 015's search export page: the SharePoint objects added to the task's items by their addresses.
+            Url,
+            // 015's older batch page names the batch file (0) and the live items (1) so.
+            Batch = BatchFile,
+            Live = BrowseMode,
+            // 015's task details and report: the search by a site query, and the preview (a kind of its own).
+            SearchByQuery = SPSiteSyntax,
+            Preview = 6
 
         }
 

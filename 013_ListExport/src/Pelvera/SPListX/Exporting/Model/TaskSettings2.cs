@@ -212,6 +212,9 @@ namespace Pelvera.SPListX.Exporting.Model
             RangeBasedOnMajorVersion = SpecificVersions,
             RangeOfDate = SpecificDateVersions,
             RangeBasedOnModifiedDate = SpecificDateVersions,
+            // 015's task report (App/ImportOptions/ExportReport): a date range, and no versions (a kind of its own).
+            Date = SpecificDateVersions,
+            None = 9,
             RangeBasedOnMinorVersion = MajorVersions,
             CurrentVersionOnly = LatestVersion,
             OnlyLatestVersion = LatestVersion,
@@ -221,7 +224,12 @@ namespace Pelvera.SPListX.Exporting.Model
             Range = SpecificVersions,
             CustomFolderName = 6,
             Custom = 7,
-            Manual = 8
+            Manual = 8,
+            // 015's version options page (App/Export/Forms/VersionOptionsPage).
+            AllVersion = AllVersions,
+            VersionRange = SpecificVersions,
+            VersionDateRange = SpecificDateVersions,
+            MajorVersion = MajorVersions
         }
     }
 
@@ -349,6 +357,11 @@ namespace Pelvera.SPListX.Exporting.Model
             /// Represents the ExportSelectedViews.
             /// </summary>
             ExportSelectedViews,
+            // 015's task report names the view column choices so (kinds of their own).
+            AllViewColumns = 4,
+            AllViewColumnsCustomColumns = 5,
+            CustomColumns = 6,
+            SelectedView = 7,
             // The same members under the names the export pages use.
             NoViewOption = DoNotExportView,
             DefaultView = ExportDefaultView,

@@ -8,11 +8,17 @@ Namespace Pelvera.Windows.Application.UI
         AngleParenthesis
         SquareBrackets
         FlowerBraces
+        ' 022's metadata options dialog names the braces style so.
+        Braces = FlowerBraces
         ' The styles that 039's task wizard pages ask for: a field in double braces or between exclamation marks.
         DoubleBrace
         Exclamation
         ' 015's folder page: no style of its own, the field delimiters it gives stand (MacroBuilderDialog.AddHyphenBeforeMacroValue).
         None
+        ' 015's file options page names the curly style Curly.
+        Curly = FlowerBraces
+        ' and its version options page CurlyBraces.
+        CurlyBraces = FlowerBraces
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
@@ -46,6 +52,10 @@ Namespace Pelvera.Windows.Application.UI
         AllThreads
         ' 027's ShareSelectionForm scans the shares on one.
         SingleThreadUsage
+        ' 027's LoadFromDCDialog names the first one (a new thread every time).
+        CreateThread = CreateNewThreadEverytime
+        ' 027's LoadFromFileDialog reads its metadata file on the thread it has (the existing one).
+        CurrentThread = ReuseExistingThreadAlways
         ' 039's item options page: a new thread, like every value but ReuseExistingThreadAlways.
         UseSeparateThread = CreateNewThreadEverytime
         ' 027's SourceBrowserForm runs its folder scans as a long process on a thread of their own.
@@ -54,12 +64,11 @@ Namespace Pelvera.Windows.Application.UI
         BackgroundWorker = CreateNewThreadEverytime
         ' 027's SelectItemsDialog runs its listings on one (a new thread).
         SingleThread = SingleThreadUsage
+        ' 022's value pickers: CustomMetadataValuesDialog loads on the background thread, MutlilineMetadataValuesDialog on a new one.
+        UseBackgroundThread = BackgroundThread
+        IfApplicationIsClosed = CreateNewThreadEverytime
         ' 027's ReImportFilter loads its rows so (a new thread).
         Auto = CreateNewThreadEverytime
-        ' 027's LoadFromFileDialog reads its metadata file so (a new thread, like every value but ReuseExistingThreadAlways).
-        CurrentThread = CreateNewThreadEverytime
-        ' 027's LoadFromDCDialog reads the directory's accounts so (a new thread).
-        CreateThread = CreateNewThreadEverytime
         ' 027's metadata viewers read their pages so (a new thread).
         SeparateThread = CreateNewThreadEverytime
         ' 027's App/Scheduling MoveFilesPage loads its items so (a new thread).

@@ -1,0 +1,201 @@
+Imports System.Windows.Forms
+Imports Pelvera.XPlica.Exporting.Model
+
+' The export wizard pages of the migrator UI (039's App\Export\Ui, ExportWizard, …): each page loads its options from
+' the task's settings and saves the user's choice back into them, as the wizard does when it leaves the page.
+Public Class ExportWizardTests
+
+    ' The pages log a failure through the application's error log writer, which the program's start creates.
+    Public Sub New()
+        Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
+        writer.ErrorLogPath = IO.Path.GetTempPath()
+    End Sub
+
+    Private Shared Function Find(Of TControl As Control)(ByVal owner As Control, ByVal name As String) As TControl
+        Return DirectCast(owner.Controls.Find(name, True)(0), TControl)
+    End Function
+
+    <Fact>
+    Public Sub FolderImportPageSavesStructureOnlyAndLoadsItBack()
+        Dim settings As New TaskSettings()
+        Using page As New App.Export.Ui.FolderImportOptionsPage("FolderImportOptions", settings)
+            page.Load()
+            Assert.True(Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.FolderStructureRadioName).Checked)
+            Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.StructureOnlyRadioName).Checked = True
+            Find(Of CheckBox)(page, App.Export.Ui.ResourceStrings.CreateUnavailableFoldersCheckBoxName).Checked = True
+            page.Save()
+        End Using
+
+        Assert.True(settings.FolderOptions.ImportFolderStructureOnly)
+        Assert.True(settings.FolderOptions.ImportWithFolderStructure)
+        Assert.False(settings.FolderOptions.ImportTopLevelOnly)
+        Assert.True(settings.FolderOptions.CreateUnavailableFolders)
+
+        Using page As New App.Export.Ui.FolderImportOptionsPage("FolderImportOptions", settings)
+            page.Load()
+            Assert.True(Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.StructureOnlyRadioName).Checked)
+        End Using
+    End Sub
+
+    ' Job 6: the collect requests' credential prompt stores the profile the user enters (part 016's profile store).
+    <Fact>
+    Public Sub CredentialPromptOkStoresTheEnteredProfile()
+        Dim profile As String = "t39-prompt-" & Guid.NewGuid().ToString("N")
+        Try
+            Using dialog As New CollectRequests.CredentialDialog()
+                dialog.ShowCredentialPrompt("Migrator", "1.0", "http://127.0.0.1/sites/a", String.Empty)
+                dialog.Show()
+                Find(Of ComboBox)(dialog, "ProfileList").Text = profile
+                Find(Of TextBox)(dialog, "PasswordTextBox").Text = "secret"
+                Find(Of Button)(dialog, "OKButton").PerformClick()
+                Assert.Equal(DialogResult.OK, dialog.DialogResult)
+                Assert.Equal(profile, dialog.UserName)
+            End Using
+            Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SharePointViewsPageSavesTheSelectedViewsOneALine()
+        Dim settings As New TaskSettings()
+        Using page As New ExportWizard.SharePointViewsPage("SharePointViews", settings)
+            page.Load()
+            Find(Of RadioButton)(page, "RadioValueSelected_1292").Checked = True
+            Dim views As TextBox = Find(Of TextBox)(page, "TxtSelectedView_9128")
+            ' The box shows its prompt until the first change clears it (as focusing it does).
+            views.Text = String.Empty
+            views.Text = "All Items" & vbCrLf & "Open Tasks"
+            page.Save()
+        End Using
+
+        Assert.Equal(ExportSharePointViewsOptions.ExportSelected, settings.Metadata.ExportSharePointViews)
+        Assert.Equal(New String() {"All Items", "Open Tasks"}, settings.Metadata.Views.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub BulkExportVersionPageSavesTheLastMajorVersionThroughThePageInterface()
+        Dim settings As New TaskSettings()
+        Using page As New ExportWizard.BulkExportVersionPage("BulkExportVersion", settings)
+            Dim wizardPage As Wizard.IWizardPage = page
+            wizardPage.Load()
+            Find(Of RadioButton)(page, ExportWizard.Strings2.GetThirdVersionRadioName()).Checked = True
+            wizardPage.Save()
+        End Using
+
+        Assert.Equal(BulkExportVersionOption.BulkExportVersion.LastMajor, settings.BulkExportVersion.option)
+    End Sub
+
+    ' Job 6: the export wizard's credentials page stores a typed account for the source site as a profile.
+    <Fact>
+    Public Sub CredentialsPageStoresTheSourceAccountAndSavesFormsSignIn()
+        Dim settings As New TaskSettings()
+        Dim profile As String = "t39-source-" & Guid.NewGuid().ToString("N")
+        Try
+            Using page As New ExportWizard.CredentialsPage("Credentials", settings)
+                page.Load()
+                Find(Of ComboBox)(page, ExportWizard.Strings2.fhc()).SelectedIndex = 1
+                Find(Of ComboBox)(page, ExportWizard.Strings2.fhf()).Text = profile
+                Find(Of TextBox)(page, ExportWizard.Strings2.grf()).Text = "secret"
+                page.Save()
+            End Using
+
+            Assert.Equal(Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.FormsAuthentication, settings.SourceSite.AuthenticationMode)
+            Assert.Equal(profile, settings.SourceSite.UserContextName)
+            Assert.True(settings.SourceSite.SaveCredential)
+            Assert.False(settings.SourceSite.UseCurrentlyLoggedOnUser)
+            Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
+    ' Job 6: the export template wizard's credential step stores a named account for the destination site.
+    <Fact>
+    Public Sub CredentialManagerStepStoresTheDestinationAccount()
+        Dim settings As New TaskSettings()
+        Dim profile As String = "t39-destination-" & Guid.NewGuid().ToString("N")
+        Try
+            Using page As New ExportTemplateWizard.CredentialManagerStepV2("CredentialManager", settings)
+                page.Load()
+                Find(Of RadioButton)(page, ExportTemplateWizard.ReportStrings.gcs()).Checked = True
+                Find(Of ComboBox)(page, ExportTemplateWizard.ReportStrings.ewu()).Text = profile
+                Find(Of TextBox)(page, ExportTemplateWizard.ReportStrings.gco()).Text = "secret"
+                page.Save()
+            End Using
+
+            Assert.Equal(Pelvera.SharePoint.Remoting.RequestManagement.StsProvider.Sts0, settings.DestinationSite.Provider)
+            Assert.Equal(profile, settings.DestinationSite.UserContextName)
+            Assert.True(settings.DestinationSite.SaveCredential)
+            Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PermissionsPageSavesTheCustomizedPermissionChoices()
+        Dim settings As New TaskSettings()
+        Using page As New ExportWizard.PermissionsPage("Permissions", settings, True)
+            page.Load()
+            Find(Of RadioButton)(page, "rdoCustomPermissions").Checked = True
+            Find(Of CheckBox)(page, "chkAddMembership").Checked = True
+            Find(Of RadioButton)(page, "rdoSkip").Checked = True
+            Find(Of CheckBox)(page, "chkMigrateGlobalGroup").Checked = False
+            Find(Of RadioButton)(page, "rdoBreakInheritThenAssignPermissions").Checked = True
+            page.Save()
+        End Using
+
+        Dim permissions As SPPermissionSettings = settings.PermissionSettings
+        Assert.Equal(SPPermissionSettings.PermissionOption.Migrate, permissions.option)
+        Assert.Equal(SPPermissionSettings.PermissionOption.Migrate, permissions.migrateRoles)
+        Assert.Equal(SPPermissionSettings.updateObjectsOption.Update, permissions.migrateRolesIfAvailable)
+        Assert.Equal(SPPermissionSettings.PermissionOption.DoNotMigrate, permissions.migrateUserAndUserGroups)
+        Assert.Equal(SPPermissionSettings.ListInheritanceOption.BreakInheritance, permissions.migratePermissionsRegardLessOfInheritance)
+    End Sub
+
+    ' Job 6: the export pages' credential step stores a typed account for the source site as a profile.
+    <Fact>
+    Public Sub SiteCredentialsPageSavesAStoredProfileForTheSourceAndTheCurrentUserForTheDestination()
+        Dim settings As New TaskSettings()
+        settings.SourceSite.UserContextType = SiteCredentialType.UseCurrentContext
+        settings.DestinationSite.UserContextType = SiteCredentialType.UseCurrentContext
+        Dim profile As String = "t39-export-" & Guid.NewGuid().ToString("N")
+        Try
+            Using page As New App.Export.Ui.SiteCredentialsPage("SiteCredentials", settings)
+                page.Load()
+                Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.byf).Checked = True
+                Find(Of ComboBox)(page, App.Export.Ui.ResourceStrings.bye).Text = profile
+                Find(Of TextBox)(page, App.Export.Ui.ResourceStrings.bxz).Text = "secret"
+                Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.bxt).Checked = True
+                page.Save()
+            End Using
+
+            Assert.Equal(SiteCredentialType.UseStoredProfile, settings.SourceSite.UserContextType)
+            Assert.Equal(profile, settings.SourceSite.UserContextName)
+            Assert.Equal(SiteCredentialType.UseCurrentContext, settings.DestinationSite.UserContextType)
+            Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
+    ' Job 5: the migration rules page turns the item level's conditions on and keeps the task's item rules.
+    <Fact>
+    Public Sub MigrationRulesPageAppliesTheItemRulesWhenTheConditionalOptionIsChosen()
+        Dim settings As New TaskSettings()
+        settings.TaskName = "RulesTask"
+        settings.ItemMetadataRules.Add(New MigrationRules("Title equals A", "Title|Eq|A"))
+        Using page As New ExportWizard.MigrationRulesPage("MigrationRules", settings)
+            page.Load()
+            Assert.False(settings.ItemRuleSettings.ApplyMigrationCondition)
+            Find(Of RadioButton)(page, ExportWizard.Strings2.ggd).Checked = True
+            page.Save()
+        End Using
+
+        Assert.True(settings.ItemRuleSettings.ApplyMigrationCondition)
+        Assert.Equal("Title equals A", Assert.Single(settings.ItemMetadataRules).DisplayRule)
+    End Sub
+
+End Class
