@@ -7,6 +7,9 @@ namespace Pelvera.Dockit
 		// The names of 027's permission pages (Wizard/Pages/PermissionOptionsPage, MappingPage).
 		AsSource = RespectiveLevels,
 		DirectFromSource = RespectiveLevels,
-		Consolidated = Consolidate
+		Consolidated = Consolidate,
+		// The names of 027's App/Scheduling PermissionsPage (the other version's twin of PermissionOptionsPage).
+		AsSource__sWith_sourcefolderstructureandpermissions = AsSource,
+		Consolidate_FlattenDirectoriesandconsolidatealldocumentsintoonelargedirectory = Consolidated
 	}
 }

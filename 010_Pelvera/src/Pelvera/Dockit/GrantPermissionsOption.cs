@@ -6,6 +6,9 @@ namespace Pelvera.Dockit
 		OnlyIfavailable,
 		// The names of 027's permission pages (Wizard/Pages/PermissionOptionsPage, MappingPage).
 		GrantPermissionsToSourceUsers = Always,
-		DonotGrantPermissions = OnlyIfavailable
+		DonotGrantPermissions = OnlyIfavailable,
+		// The names of 027's App/Scheduling PermissionsPage (the other version's twin of PermissionOptionsPage).
+		Yes_GrantsDestinationuserloggedInivefullrightstotheDocumentLibrariesrootanditscontent = GrantPermissionsToSourceUsers,
+		No_PermissionsToTheDocumentLibraryRoothasToBeGrantedOrTakenaway = DonotGrantPermissions
 	}
 }

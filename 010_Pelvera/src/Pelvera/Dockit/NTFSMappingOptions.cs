@@ -8,6 +8,9 @@ namespace Pelvera.Dockit
 		// The names of 027's permission pages (Wizard/Pages/PermissionOptionsPage, MappingPage).
 		DoNoMigrateNTFSPermission = DoNotAssignNTFSPermissions,
 		MigrateNTFSPermissionFromSourceToDestinationRootFolder = AssignFromMapping,
-		MapByNameWithDestSharePermissions = AssignFromMapping
+		MapByNameWithDestSharePermissions = AssignFromMapping,
+		// The names of 027's App/Scheduling PermissionsPage (the other version's twin of PermissionOptionsPage).
+		DonotMigrateNTFSSettings = DoNoMigrateNTFSPermission,
+		Migrate_MigrateNTFSPermissionsoftheusernames = MigrateNTFSPermissionFromSourceToDestinationRootFolder
 	}
 }

@@ -8,6 +8,10 @@ namespace Pelvera.Dockit
 		// The names of 027's permission pages (Wizard/Pages/PermissionOptionsPage, MappingPage).
 		SkipExistingPermissions = Skip,
 		MergeWithExistingPermissions = Merge,
-		ReplaceExistingPermissionsWithSource = Replace
+		ReplaceExistingPermissionsWithSource = Replace,
+		// The names of 027's App/Scheduling PermissionsPage (the other version's twin of PermissionOptionsPage).
+		Skip_LeaveExistingPermissions = SkipExistingPermissions,
+		Merge_MergeSourceAndDestinationPermissions = MergeWithExistingPermissions,
+		Replace_ReplaceSourcePermissionsOnExistingDocuments = ReplaceExistingPermissionsWithSource
 	}
 }
