@@ -10,6 +10,9 @@ namespace Pelvera.Dockit
 		Consolidated = Consolidate,
 		// The names of 027's App/Scheduling PermissionsPage (the other version's twin of PermissionOptionsPage).
 		AsSource__sWith_sourcefolderstructureandpermissions = AsSource,
-		Consolidate_FlattenDirectoriesandconsolidatealldocumentsintoonelargedirectory = Consolidated
+		Consolidate_FlattenDirectoriesandconsolidatealldocumentsintoonelargedirectory = Consolidated,
+		// The names of 027's App/Credentials PermissionsPage (its twin is PermissionOptionsPage too).
+		Assigne_PermissionType = AsSource,
+		Assigne_Permission_Level = Consolidated
 	}
 }

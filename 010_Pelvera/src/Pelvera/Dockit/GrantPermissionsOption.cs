@@ -9,6 +9,9 @@ namespace Pelvera.Dockit
 		DonotGrantPermissions = OnlyIfavailable,
 		// The names of 027's App/Scheduling PermissionsPage (the other version's twin of PermissionOptionsPage).
 		Yes_GrantsDestinationuserloggedInivefullrightstotheDocumentLibrariesrootanditscontent = GrantPermissionsToSourceUsers,
-		No_PermissionsToTheDocumentLibraryRoothasToBeGrantedOrTakenaway = DonotGrantPermissions
+		No_PermissionsToTheDocumentLibraryRoothasToBeGrantedOrTakenaway = DonotGrantPermissions,
+		// The names of 027's App/Credentials PermissionsPage (its twin is PermissionOptionsPage too).
+		Document_Folder_Level_Permission = GrantPermissionsToSourceUsers,
+		Existing_Document_Lib_Permission = DonotGrantPermissions
 	}
 }

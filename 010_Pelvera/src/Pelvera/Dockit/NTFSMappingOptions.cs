@@ -11,6 +11,9 @@ namespace Pelvera.Dockit
 		MapByNameWithDestSharePermissions = AssignFromMapping,
 		// The names of 027's App/Scheduling PermissionsPage (the other version's twin of PermissionOptionsPage).
 		DonotMigrateNTFSSettings = DoNoMigrateNTFSPermission,
-		Migrate_MigrateNTFSPermissionsoftheusernames = MigrateNTFSPermissionFromSourceToDestinationRootFolder
+		Migrate_MigrateNTFSPermissionsoftheusernames = MigrateNTFSPermissionFromSourceToDestinationRootFolder,
+		// The names of 027's App/Credentials PermissionsPage (its twin is PermissionOptionsPage too).
+		NO_PERMISSION = DoNoMigrateNTFSPermission,
+		DEFAULT_PERMISSION = MigrateNTFSPermissionFromSourceToDestinationRootFolder
 	}
 }
