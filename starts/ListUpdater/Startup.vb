@@ -41,6 +41,7 @@ Module Startup
 
     ''' <summary>Opens what the arguments name for the task; False when they name nothing.</summary>
     Friend Function Run(ByVal arguments() As String) As Boolean
+        If IsMigratorVerb(arguments) Then Return RunMigrator(arguments)
         If arguments.Length < 2 Then Return False
         Dim taskName As String = arguments(0)
         Dim taskType As String = arguments(1)

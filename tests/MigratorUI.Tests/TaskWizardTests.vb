@@ -3,8 +3,8 @@ Imports System.Windows.Forms
 Imports Pelvera.XPlica.Exporting.Model
 Imports Pelvera.XPlica.UIManagement
 
-' Jobs 1 and 2 of the migrator UI (039): the task wizard as the start opens it, through the migrator's TaskWizardManager
-' (ShowWizard, or LibraryTaskWizard with the manager as its WizardBaseObject, as ShowWizard makes it). The program data root is a folder of this test's own.
+' Job 2 of the migrator UI (039): the task wizard as the start opens it (job 1 through the start itself: StartTests.vb),
+' here LibraryTaskWizard with the migrator's TaskWizardManager as its WizardBaseObject, as ShowWizard makes it. The program data root is a folder of this test's own.
 Public Class TaskWizardTests
     Implements IDisposable
 
@@ -16,40 +16,6 @@ Public Class TaskWizardTests
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", _folder)
         Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
         writer.ErrorLogPath = Path.GetTempPath()
-    End Sub
-
-    <Fact>
-    Public Sub NewDefaultTaskIsNamedOnItsLastPageAndFinishSavesIt()
-        Dim manager As New TaskWizardManager With {.TaskName = "", .TaskType = "Default", .IsNewTask = True}
-        Dim firstPageShown As Boolean
-        ' The wizard is modal: once it is up, the test works it from a timer of the same message loop.
-        Dim timer As New Timer With {.Interval = 200}
-        AddHandler timer.Tick, Sub()
-                                   timer.Stop()
-                                   Dim wizard As Wizards.LibraryTaskWizard = Application.OpenForms.OfType(Of Wizards.LibraryTaskWizard)().Single()
-                                   Try
-                                       firstPageShown = TypeOf wizard.Navigator Is Wizards.Navigators.DefaultTaskNavigator AndAlso wizard.Controls.Find("UrlTextBox", True).Length = 2
-                                       ' Leaving the credential page connects both sites through the request-parity check (hidden
-                                       ' key values): the test begins behind it, on the task settings page, as the navigator
-                                       ' activates it.
-                                       CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView("TaskSettingsViewName")
-                                       wizard.Controls.Find("txtExportTaskName", True)(0).Text = "WizardJob1"
-                                       DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
-                                   Finally
-                                       ' Whatever failed, the modal wizard is closed so that the test ends.
-                                       If wizard.DialogResult = DialogResult.None Then wizard.DialogResult = DialogResult.Abort
-                                   End Try
-                               End Sub
-        timer.Start()
-        Dim result As DialogResult = manager.ShowWizard()
-        timer.Dispose()
-
-        Assert.Equal(DialogResult.OK, result)
-        Assert.True(firstPageShown)
-        Assert.Equal("WizardJob1", manager.TaskName)
-        Dim saved As TaskSettings = TaskSettings.GetTaskLevelSetting("WizardJob1", "Default")
-        Assert.Equal("WizardJob1", saved.TaskName)
-        Assert.Equal("Default", saved.TaskType)
     End Sub
 
     ' Job 2 (bulk task): a task type other than "Default"/"BatchTask" opens the bulk navigator, whose first page shows

@@ -1,0 +1,33 @@
+' The migrator's start, written beside the list updater's (Startup.vb), behind the same licence check (Main): the
+' migrator's main window is not in the first commit, so the start opens, for the named task, what it would open:
+'     ListUpdater.exe migrate <task> <task type>     the migrator's task wizard (039 Pelvera.XPlica.UIManagement.
+'                                                    TaskWizardManager, whose LibraryTaskWizard picks its pages by the task
+'                                                    type: Default, BatchTask, any other = bulk); a name that no saved
+'                                                    task has opens the wizard for a new task
+' A saved migrator task runs through 042 (AppTaskMonitor.exe).
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("MigratorUI.Tests")>
+
+Partial Module Startup
+
+    ''' <summary>The migrator's verbs: True when the first argument names one (the rest is then its task and type).</summary>
+    Friend Function IsMigratorVerb(ByVal arguments() As String) As Boolean
+        Return arguments.Length > 0 AndAlso String.Equals(arguments(0), "migrate", StringComparison.OrdinalIgnoreCase)
+    End Function
+
+    ''' <summary>Opens what the migrator's verb names; False when the arguments name nothing or the wizard was not finished.</summary>
+    Friend Function RunMigrator(ByVal arguments() As String) As Boolean
+        If arguments.Length <> 3 Then Return False
+        Return ShowMigratorTaskWizard(arguments(1), arguments(2))
+    End Function
+
+    ''' <summary>Opens the migrator's task wizard; True when it was finished (the task saved).</summary>
+    Friend Function ShowMigratorTaskWizard(ByVal taskName As String, ByVal taskType As String) As Boolean
+        Dim manager As New Pelvera.XPlica.UIManagement.TaskWizardManager()
+        manager.ApplicationPath = Application.StartupPath
+        manager.IsNewTask = Not Pelvera.XPlica.TaskManagerBase.IsTaskExists(taskName)
+        manager.TaskName = If(manager.IsNewTask, String.Empty, taskName)
+        manager.TaskType = taskType
+        Return manager.ShowWizard() = DialogResult.OK
+    End Function
+
+End Module

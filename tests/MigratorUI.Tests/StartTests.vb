@@ -1,0 +1,61 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Pelvera.XPlica.Exporting.Model
+Imports Pelvera.XPlica.UIManagement
+
+' Job 1 of the migrator UI (039) from the start (starts/ListUpdater, Startup.Migrator.vb), behind its licence check
+' (Startup.Run): "migrate <task> <task type>" opens the migrator's task wizard. The program data root is a folder of
+' this test's own.
+Public Class StartTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "MigratorUI.Tests", Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", _folder)
+        ' Task settings read their schedule from the scheduler; its jobs stay in the test's folder.
+        Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", _folder)
+        Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
+        writer.ErrorLogPath = Path.GetTempPath()
+    End Sub
+
+    ' A task name that no saved task has opens the library-to-library wizard for a new task on its credential page; the
+    ' task is named on its last page and Finish saves it where 042's runner reads it (TaskSettings.GetTaskLevelSetting).
+    <Fact>
+    Public Sub MigrateVerbOpensTheWizardForANewTaskAndFinishSavesIt()
+        Dim firstPageShown As Boolean
+        ' The wizard is modal: once it is up, the test works it from a timer of the same message loop.
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim wizard As Wizards.LibraryTaskWizard = Application.OpenForms.OfType(Of Wizards.LibraryTaskWizard)().Single()
+                                   Try
+                                       firstPageShown = TypeOf wizard.Navigator Is Wizards.Navigators.DefaultTaskNavigator AndAlso wizard.Controls.Find("UrlTextBox", True).Length = 2 AndAlso wizard.WizardBaseObject.IsNewTask
+                                       ' Leaving the credential page connects both sites through the request-parity check (hidden
+                                       ' key values): the test begins behind it, on the task settings page, as the navigator
+                                       ' activates it.
+                                       CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView("TaskSettingsViewName")
+                                       wizard.Controls.Find("txtExportTaskName", True)(0).Text = "WizardJob1"
+                                       DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
+                                   Finally
+                                       ' Whatever failed, the modal wizard is closed so that the test ends.
+                                       If wizard.DialogResult = DialogResult.None Then wizard.DialogResult = DialogResult.Abort
+                                   End Try
+                               End Sub
+        timer.Start()
+        Dim finished As Boolean = ListUpdater.Startup.Run({"migrate", "WizardJob1", "Default"})
+        timer.Dispose()
+
+        Assert.True(finished)
+        Assert.True(firstPageShown)
+        Dim saved As TaskSettings = TaskSettings.GetTaskLevelSetting("WizardJob1", "Default")
+        Assert.Equal("WizardJob1", saved.TaskName)
+        Assert.Equal("Default", saved.TaskType)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
+        If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
+    End Sub
+
+End Class
