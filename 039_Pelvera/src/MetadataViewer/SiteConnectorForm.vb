@@ -11,9 +11,9 @@ Public Partial Class SiteConnectorForm
     Inherits Form
     Private siteUrl As String = String.Empty
     Private uiState As DataTable = Nothing
-    Private allSitActivityDict As Dictionary(Of String, ActivityLogExport.SiteRecord) = Nothing
-    Private xPlicaChannelFactory As ChannelFactory(Of ActivityLogExport.ISiteActivityService)
-    Private xPlicaProxy As ActivityLogExport.ISiteActivityService
+    Private allSitActivityDict As Dictionary(Of String, Pelvera.Dockit.UIManagement.FederatedSiteActivity) = Nothing
+    Private xPlicaChannelFactory As ChannelFactory(Of ActivityExport.ISiteActivityService)
+    Private xPlicaProxy As ActivityExport.ISiteActivityService
     Private allConfiguredSites As List(Of String) = New List(Of String)
     Private SiteUrlDataColumn As DataColumn = New DataColumn("SiteUrl", GetType([String]), String.Empty, MappingType.Attribute)
     ''' <summary>
@@ -68,7 +68,7 @@ Public Partial Class SiteConnectorForm
         Try
             Dim addressStrong As String = [String].Format(My.Resources.WebServiceAddressFormat, AppHost.AccountSettingsStore.GetXPlicaServiceName())
             Logging.LogManager.GetLogger().WriteToLog("WS_Delete_Dialog", My.Resources.MSG_HEADER_WEB_SERVICE, addressStrong)
-            xPlicaChannelFactory = New ChannelFactory(Of ActivityLogExport.ISiteActivityService)(New NetNamedPipeBinding(NetNamedPipeSecurityMode.[None]), New EndpointAddress(addressStrong))
+            xPlicaChannelFactory = New ChannelFactory(Of ActivityExport.ISiteActivityService)(New NetNamedPipeBinding(NetNamedPipeSecurityMode.[None]), New EndpointAddress(addressStrong))
             ' A new factory and channel are made for each operation, and CloseChannel closes them
             ' afterwards.
             xPlicaProxy = xPlicaChannelFactory.CreateChannel()
@@ -357,12 +357,12 @@ Public Partial Class SiteConnectorForm
                 If allSitActivityDict.Keys.Count > 0 Then
                     For Each id As String In allSitActivityDict.Keys
                         Try
-                            Dim site As ActivityLogExport.SiteRecord = allSitActivityDict(id)
+                            Dim site As Pelvera.Dockit.UIManagement.FederatedSiteActivity = allSitActivityDict(id)
                             Dim status As String = String.Empty
                             Dim statusImage As Image = My.Resources.CON_Inactive
                             ' A status outside these three cases leaves empty status text with the
                             ' inactive image.
-                            Select Case site.Status
+                            Select Case site.IsActive
                                 Case SiteStatus.Inactive
                                     status = My.Resources.INACTIVE
                                     statusImage = My.Resources.CON_Inactive
