@@ -196,3 +196,30 @@ Partial Public Class WizardPageBase
 End Class
 
 End Namespace
+
+Namespace usynL
+
+''' <summary>
+''' The status line a page shows while it works, through the page interface (039's metadata lookup page implements it;
+''' every other page keeps the text here).
+''' </summary>
+Partial Public Interface IWizardPage
+    Property StatusText() As String
+End Interface
+
+Partial Public Class WizardPageBase
+
+    Private pageStatusText As String
+
+    Private Property IWizardPage_StatusText() As String Implements IWizardPage.StatusText
+        Get
+            Return pageStatusText
+        End Get
+        Set(ByVal value As String)
+            pageStatusText = value
+        End Set
+    End Property
+
+End Class
+
+End Namespace

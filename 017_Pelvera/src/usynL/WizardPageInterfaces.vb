@@ -31,7 +31,7 @@ Public Interface ISupportCustomization
 End Interface
 
 Public Interface __nd37c6febecba7c9bded4ecf5
-    Inherits IWizardViewTransition
+    Inherits IWizardPage
 End Interface
 
 ''' <summary>

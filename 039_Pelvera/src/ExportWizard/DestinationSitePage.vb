@@ -7,7 +7,7 @@ Partial Public Class DestinationSitePage
     Implements usynL.IWizardPage
 
     Private m_taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
-    Private dest As __n9571a7e38acef1757c493517.SiteConnection
+    Private dest As SiteConnection
     Private _temp As String
     Private m_provider As StsProvider = StsProvider.None
     Private WithEvents processStatusUpdater As New usynL.ProgressReporter(True)
@@ -82,7 +82,7 @@ Partial Public Class DestinationSitePage
         End Get
     End Property
 
-    Public ReadOnly Property SiteContext() As __n9571a7e38acef1757c493517.SiteConnection
+    Public ReadOnly Property SiteContext() As SiteConnection
         Get
             Return dest
         End Get

@@ -25,7 +25,7 @@ Namespace ExportWizard
         Private XPlicaWebError As String = String.Empty
         Private SourceSiteError As String = String.Empty
 
-        Private XPlicaSourceWeb As SiteModel.SiteConnection
+        Private XPlicaSourceWeb As SiteConnection
         Private siteUrl As String
         Private sourceRequest As CollectionModel.NodeFilter
         Private sSourceSiteUserName As String
@@ -93,7 +93,7 @@ Namespace ExportWizard
             End Get
         End Property
 
-        Public ReadOnly Property SourceWeb() As SiteModel.SiteConnection
+        Public ReadOnly Property SourceWeb() As SiteConnection
             Get
                 Return XPlicaSourceWeb
             End Get

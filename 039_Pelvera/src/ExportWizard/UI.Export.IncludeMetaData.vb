@@ -11,7 +11,7 @@ Friend Class SharePointColumnsPage
     Implements usynL.IWizardPage
 
     Private ReadOnly exportTaskSettings As TaskSettings
-    Private ReadOnly lookupSettings As LookupStrategy
+    Private ReadOnly lookupSettings As LookupDataFile
     Private WithEvents processStatusUpdater As New usynL.ProgressReporter(False)
     Friend Sub New(ByVal name As String, ByVal settings As TaskSettings)
         MyBase.New(name)

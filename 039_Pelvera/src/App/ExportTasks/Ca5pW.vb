@@ -41,20 +41,20 @@ Namespace App.ExportTasks
         ''' <summary>
         ''' SourceCredential reads this connection, so it must be set before that property is used.
         ''' </summary>
-        Public Property SourceWeb As __n9571a7e38acef1757c493517.SiteConnection
+        Public Property SourceWeb As SiteConnection
             Get
                 Return ppyWz
             End Get
-            Set(ByVal value As __n9571a7e38acef1757c493517.SiteConnection)
+            Set(ByVal value As SiteConnection)
                 ppyWz = value
             End Set
         End Property
 
-        Public Property DestinationWeb As __n9571a7e38acef1757c493517.SiteConnection
+        Public Property DestinationWeb As SiteConnection
             Get
                 Return bzy
             End Get
-            Set(ByVal value As __n9571a7e38acef1757c493517.SiteConnection)
+            Set(ByVal value As SiteConnection)
                 bzy = value
             End Set
         End Property
@@ -373,20 +373,20 @@ Namespace App.ExportTasks
         ''' <summary>
         ''' SourceCredential reads this connection, so it must be set before that property is used.
         ''' </summary>
-        Public Property SourceWeb As __n9571a7e38acef1757c493517.SiteConnection
+        Public Property SourceWeb As SiteConnection
             Get
                 Return ppyWz
             End Get
-            Set(ByVal value As __n9571a7e38acef1757c493517.SiteConnection)
+            Set(ByVal value As SiteConnection)
                 ppyWz = value
             End Set
         End Property
 
-        Public Property DestinationWeb As __n9571a7e38acef1757c493517.SiteConnection
+        Public Property DestinationWeb As SiteConnection
             Get
                 Return cae
             End Get
-            Set(ByVal value As __n9571a7e38acef1757c493517.SiteConnection)
+            Set(ByVal value As SiteConnection)
                 cae = value
             End Set
         End Property
