@@ -223,3 +223,23 @@ Partial Public Class WizardPageBase
 End Class
 
 End Namespace
+
+Namespace usynL
+
+''' <summary>
+''' The publish wizard's site pages: an entry's error shown beside it (message first, then the caption) and cleared when
+''' the user changes an entry of the connection (InvalidateMigrationProperties, as ResetState).
+''' </summary>
+Partial Public Class WizardPageBase
+
+    Protected Sub ShowValidationError(ByVal targetControl As Control, ByVal message As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon)
+        ShowError(targetControl, caption, message, buttons, icon)
+    End Sub
+
+    Protected Sub InvalidateMigrationProperties()
+        ClearError()
+    End Sub
+
+End Class
+
+End Namespace

@@ -294,10 +294,10 @@ Namespace ExportWizard
                 m_TaskSettings.SourceSite.UseCurrentlyLoggedOnUser = False
                 m_TaskSettings.SourceSite.UserContextName = System.Environment.UserDomainName & Strings2.GetDomainSeparator() & System.Environment.UserName
                 m_TaskSettings.SourceSite.SaveCredential = False
-                m_TaskSettings.SourceSite.UseModernAuthentication = keyChecked
+                m_TaskSettings.SourceSite.HasSharedCredentials = keyChecked
             Else
                 m_TaskSettings.SourceSite.Provider = StsProvider.NtlmOrKerberos
-                m_TaskSettings.SourceSite.UseModernAuthentication = False
+                m_TaskSettings.SourceSite.HasSharedCredentials = False
                 Select Case AuthenticationModeBox.SelectedIndex
                     Case 0
                         m_TaskSettings.SourceSite.AuthenticationMode = SPAuthenticationMode.Ntlm
@@ -488,7 +488,7 @@ Namespace ExportWizard
                     XPlicaWebError = String.Empty
                 End If
                 IsDirty = True
-            Catch ex As SiteModel.ProcessException
+            Catch ex As ProcessException
                 ' Prefers the SOAP fault detail text and falls back to the exception message when
                 ' the detail is empty.
                 If ex.InnerException IsNot Nothing Then

@@ -342,6 +342,8 @@ Namespace Pelvera.SharePoint.Remoting
         SharePoint2013 = 3
         ' 022's metadata options dialog names the 2013 family (version 15) so.
         Family15 = SharePoint2013
+        ' 039's publish wizard source page names the 2013 family (web applications of version 15) so.
+        WebApp15 = SharePoint2013
         ' The names 013's list exporter (and 018) compare a server's family with.
         Unknown = -1
         Foundation2010 = SharePoint2010
