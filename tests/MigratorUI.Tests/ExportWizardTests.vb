@@ -198,4 +198,28 @@ Public Class ExportWizardTests
         Assert.Equal("Title equals A", Assert.Single(settings.ItemMetadataRules).DisplayRule)
     End Sub
 
+    ' Job 6: the publish wizard's source site page shows a task's stored sign-in: its authentication and the stored
+    ' profile, with the password masked.
+    <Fact>
+    Public Sub SourceSitePageShowsTheTasksStoredProfileMaskedWithItsAuthentication()
+        Dim settings As New TaskSettings()
+        Dim profile As String = "t39-publish-" & Guid.NewGuid().ToString("N")
+        settings.SourceSite.URL = "http://localhost/sites/source"
+        settings.SourceSite.Provider = Pelvera.SharePoint.Remoting.RequestManagement.StsProvider.NtlmOrKerberos
+        settings.SourceSite.AuthenticationMode = Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.Kerberos
+        settings.SourceSite.UseCurrentlyLoggedOnUser = False
+        settings.SourceSite.UserContextName = profile
+        Try
+            AppHost.CredentialStore.AddCredential(profile, "secret")
+            Using page As New ExportWizard.SourceSitePage("SourceSite", settings)
+                page.Load()
+                Assert.Equal(1, Find(Of ComboBox)(page, ExportWizard.Strings2.GetAuthenticationModeBoxName()).SelectedIndex)
+                Assert.Equal(profile, Find(Of ComboBox)(page, ExportWizard.Strings2.GetProfileComboName()).Text)
+                Assert.Equal(ExportWizard.Strings2.GetSavedPasswordMask(), Find(Of TextBox)(page, ExportWizard.Strings2.GetPasswordBoxName()).Text)
+            End Using
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
 End Class
