@@ -222,4 +222,20 @@ Public Class ExportWizardTests
         End Try
     End Sub
 
+    ' Job 6: the publish wizard's destination page shows a task that signs in through the identity manager (the
+    ' PowerShell provider) as its fourth entry, with the signed-in Windows account.
+    <Fact>
+    Public Sub DestinationSitePageShowsTheIdentityManagerSignInAsTheCurrentAccount()
+        Dim settings As New TaskSettings()
+        settings.DestinationSite.URL = "http://localhost/sites/destination"
+        settings.DestinationSite.Provider = Pelvera.SharePoint.Remoting.RequestManagement.StsProvider.PowerShell
+        settings.DestinationSite.UseCurrentlyLoggedOnUser = True
+        Using page As New ExportWizard.DestinationSitePage("DestinationSite", settings)
+            page.Load()
+            Assert.Equal(3, Find(Of ComboBox)(page, "FarmComboBox").SelectedIndex)
+            Assert.Equal(Environment.UserDomainName & "\" & Environment.UserName, Find(Of ComboBox)(page, "UsernameTextBox").Text)
+            Assert.Equal("http://localhost/sites/destination", Find(Of TextBox)(page, "MFAEndPointComboBox").Text)
+        End Using
+    End Sub
+
 End Class

@@ -243,3 +243,20 @@ Partial Public Class WizardPageBase
 End Class
 
 End Namespace
+
+Namespace usynL
+
+''' <summary>The publish wizard's destination page: its subtitle as its designer sets it, and its errors cleared.</summary>
+Partial Public Class WizardPageBase
+
+    Protected Sub SetSubtitle(ByVal text As String)
+        Subtitle = text
+    End Sub
+
+    Protected Sub ClearErrors()
+        ClearError()
+    End Sub
+
+End Class
+
+End Namespace

@@ -133,42 +133,38 @@ Namespace ServiceProbing
 
 End Namespace
 
-Namespace Pelvera.SharePoint.Remoting
+''' <summary>The opened site's values under the site pages' names (in the global namespace: every page sees them).</summary>
+Partial Public Module SiteConnectionValues
 
-    ''' <summary>The opened site's values under the site pages' names.</summary>
-    Public Module SiteConnectionValues
+    <Extension()>
+    Public Function Configuration(ByVal web As SPWeb) As SPVersion
+        Return web.Version
+    End Function
 
-        <Extension()>
-        Public Function Configuration(ByVal web As SPWeb) As SPVersion
-            Return web.Version
-        End Function
+    <Extension()>
+    Public Function GetVersion(ByVal web As SPWeb) As SPVersion
+        Return web.Version
+    End Function
 
-        <Extension()>
-        Public Function GetVersion(ByVal web As SPWeb) As SPVersion
-            Return web.Version
-        End Function
+    <Extension()>
+    Public Function GetUrl(ByVal web As SPWeb) As String
+        Return web.Url
+    End Function
 
-        <Extension()>
-        Public Function GetUrl(ByVal web As SPWeb) As String
-            Return web.Url
-        End Function
+    <Extension()>
+    Public Function GetCredentials(ByVal web As SPWeb) As ICredentials
+        Return web.RequestManager.GetCredentials()
+    End Function
 
-        <Extension()>
-        Public Function GetCredentials(ByVal web As SPWeb) As ICredentials
-            Return web.RequestManager.GetCredentials()
-        End Function
+    ''' <summary>The site's name: its title.</summary>
+    <Extension()>
+    Public Function Name(ByVal web As SPWeb) As String
+        Return web.Title
+    End Function
 
-        ''' <summary>The site's name: its title.</summary>
-        <Extension()>
-        Public Function Name(ByVal web As SPWeb) As String
-            Return web.Title
-        End Function
+    <Extension()>
+    Public Function GetVersionFamily(ByVal version As SPVersion) As SPVersionFamily
+        Return version.Family
+    End Function
 
-        <Extension()>
-        Public Function GetVersionFamily(ByVal version As SPVersion) As SPVersionFamily
-            Return version.Family
-        End Function
-
-    End Module
-
-End Namespace
+End Module
