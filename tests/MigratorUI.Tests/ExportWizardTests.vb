@@ -238,4 +238,26 @@ Public Class ExportWizardTests
         End Using
     End Sub
 
+    ' Job 6: the App\Export\Ui destination page of a task whose destination signs in with the source's account shows
+    ' the source's stored profile, its password masked.
+    <Fact>
+    Public Sub DestinationPageOfAnInheritedSignInShowsTheSourcesStoredProfile()
+        Dim settings As New TaskSettings()
+        Dim profile As String = "t39-inherited-" & Guid.NewGuid().ToString("N")
+        settings.SourceSite.UserContextType = SiteCredentialType.UseStoredProfile
+        settings.SourceSite.UserContextName = profile
+        settings.DestinationSite.UserContextType = SiteCredentialType.UseInherited
+        Try
+            AppHost.CredentialStore.AddCredential(profile, "secret")
+            Using page As New App.Export.Ui.DestinationSitePage("DestinationSite", settings)
+                page.Load()
+                Assert.True(Find(Of RadioButton)(page, "UserCredentialsRadioButton").Checked)
+                Assert.Equal(profile, Find(Of ComboBox)(page, "UserNameComboBox").Text)
+                Assert.Equal(App.Export.Ui.ResourceStrings.StoredPasswordMask(), Find(Of TextBox)(page, "PasswordTextBox").Text)
+            End Using
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
 End Class

@@ -260,3 +260,21 @@ Partial Public Class WizardPageBase
 End Class
 
 End Namespace
+
+Namespace WizardFramework
+
+''' <summary>The help topic of an App\Export\Ui page, as its designer sets it (the page's help string).</summary>
+Partial Public Class WizardPageBase
+
+    Public Property HelpKeyword() As String
+        Get
+            Return HelpString
+        End Get
+        Set(ByVal value As String)
+            HelpString = value
+        End Set
+    End Property
+
+End Class
+
+End Namespace

@@ -3,7 +3,7 @@
 ' the task wizard manager's sample file display: the file is written to the temporary folder and opened.
 Namespace ReferenceSelection
 
-    Public Interface ExportWizardContext
+    Partial Public Interface ExportWizardContext
         Property TaskSettings() As Pelvera.XPlica.Exporting.Model.TaskSettings
     End Interface
 

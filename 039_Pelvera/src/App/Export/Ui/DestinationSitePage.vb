@@ -10,7 +10,7 @@ Public Class DestinationSitePage
     Implements WizardFramework.IWizardPage
 
     Private taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
-    Private remoteSession As RemoteSessions.IRemoteSessionSource
+    Private remoteSession As SiteConnection
     Private siteUrl As String
     Private WithEvents ConnectionTask As New WizardFramework.BackgroundTask(False)
     Private errorMessage As String = String.Empty
@@ -81,7 +81,7 @@ Public Class DestinationSitePage
         End Get
     End Property
 
-    Public ReadOnly Property ConnectedSite() As RemoteSessions.IRemoteSessionSource
+    Public ReadOnly Property ConnectedSite() As SiteConnection
         Get
             Return remoteSession
         End Get
@@ -111,15 +111,15 @@ Public Class DestinationSitePage
 
             Select Case taskSettings.DestinationSite.UserContextType
 
-                Case SiteCredentialType.DefaultNetworkCredential
+                Case SiteCredentialType.UseCurrentContext
                     DefaultCredentialsRadioButton.Checked = True
 
-                Case SiteCredentialType.UserNamePassword, SiteCredentialType.PromptForCredential
+                Case SiteCredentialType.UseStoredProfile, SiteCredentialType.UseCredential
                     UserCredentialsRadioButton.Checked = True
                     LoadStoredUser(taskSettings.DestinationSite.UserContextName)
 
                 ' This reuses the source site's user name for the destination.
-                Case SiteCredentialType.SourceSiteCredential
+                Case SiteCredentialType.UseInherited
                     UserCredentialsRadioButton.Checked = True
                     LoadStoredUser(taskSettings.SourceSite.UserContextName)
 
@@ -242,11 +242,11 @@ Public Class DestinationSitePage
 
         If DefaultCredentialsRadioButton.Checked Then
 
-            taskSettings.DestinationSite.UserContextType = SiteCredentialType.DefaultNetworkCredential
+            taskSettings.DestinationSite.UserContextType = SiteCredentialType.UseCurrentContext
             taskSettings.DestinationSite.UserContextName = String.Empty
         ElseIf UserCredentialsRadioButton.Checked And SaveCredentialCheckBox.Checked Then
 
-            taskSettings.DestinationSite.UserContextType = SiteCredentialType.UserNamePassword
+            taskSettings.DestinationSite.UserContextType = SiteCredentialType.UseStoredProfile
             taskSettings.DestinationSite.UserContextName = SecondaryLogin
             taskSettings.DestinationSite.SaveCredential = SaveCredentialCheckBox.Checked
 
@@ -264,7 +264,7 @@ Public Class DestinationSitePage
         Else
             ' User credentials without the save option are kept as a name only; the password is
             ' not stored.
-            taskSettings.DestinationSite.UserContextType = SiteCredentialType.PromptForCredential
+            taskSettings.DestinationSite.UserContextType = SiteCredentialType.UseCredential
             taskSettings.DestinationSite.UserContextName = SecondaryLogin
         End If
 
@@ -401,15 +401,15 @@ Public Class DestinationSitePage
 
             ' An unknown server version is an error. It returns before the service check, so
             ' servicesInstalled stays False.
-            If remoteSession.VersionInfo().Family() = Pelvera.Office.SharePoint.Remoting.SPVersionFamily.VersionUnknown Then
+            If remoteSession.VersionInfo().Family() = Pelvera.SharePoint.Remoting.SPVersionFamily.Unknown Then
                 errorMessage = ResourceStrings.UnknownSiteVersion()
                 Return
             End If
 
+            Dim serviceHostName As String = Nothing
+            servicesInstalled = Pelvera.XPlica.Exporting.ProcessManagement.SPFeatureVerifier.VerifyXPlicaServicesExistence(remoteSession.SiteUrl(), remoteSession.SiteUrl(), servicesClient, remoteSession.VersionInfo(), serviceHostName)
 
-            servicesInstalled = Pelvera.XPlica.Exporting.ProcessManagement.SPFeatureVerifier.VerifyXPlicaServicesExistence(remoteSession.SiteUrl(), servicesClient, remoteSession.VersionInfo())
-
-        Catch ex As RemoteSessions.RemoteException
+        Catch ex As RemotingException
 
             If Not ex.InnerException Is Nothing Then
                 ' The SOAP fault detail is preferred. If it is empty, the inner exception's

@@ -66,7 +66,7 @@ Partial Public Class SiteCredentialPage
 
 
 #Region "Public Members"
-    Private siteConnection As RemoteBrowsing.IRemoteSessionSource
+    Private siteConnection As SiteConnection
     Private siteUrl As String
     Private networkCredential As System.Net.NetworkCredential
     Private siteClient As SiteServices.SiteClient
@@ -89,7 +89,7 @@ Partial Public Class SiteCredentialPage
         End Get
     End Property
 
-    Public ReadOnly Property ConnectionResult() As RemoteBrowsing.IRemoteSessionSource
+    Public ReadOnly Property ConnectionResult() As SiteConnection
         Get
             Return siteConnection
         End Get
@@ -120,14 +120,14 @@ Partial Public Class SiteCredentialPage
 
             Select Case taskSettings.SourceSite.UserContextType
 
-                Case SiteCredentialType.IdentifierAssociated, SiteCredentialType.WSSDefault
+                Case SiteCredentialType.UseCurrentContext
                     currentUserRadio.Checked = True
 
                     ' For integrated login the box shows the Windows account as domain, separator,
                     ' then user name.
                     UserComboBox.Text = Environment.UserDomainName & ResourceStrings.DomainSeparator & Environment.UserName
 
-                Case SiteCredentialType.ExplicitCredentials, SiteCredentialType.OSUser
+                Case SiteCredentialType.UseStoredProfile, SiteCredentialType.UseCredential
                     specifiedUserRadio.Checked = True
                     ' A saved account is selected and shown with the placeholder. An unsaved one
                     ' is shown by name, and focus moves to the password box for typing.
@@ -216,7 +216,7 @@ Partial Public Class SiteCredentialPage
             If errorMessage = String.Empty Then
                 ' Tag holds the site URL reported by the server, not the typed text, and Save
                 ' stores this value.
-                siteUrlTextBox.Tag = siteConnection.GetSiteUrl()
+                siteUrlTextBox.Tag = siteConnection.SiteUrl()
 
             Else
                 siteUrlTextBox.Tag = ""
@@ -246,12 +246,12 @@ Partial Public Class SiteCredentialPage
         Dim Identifier As String = UserComboBox.Text.Trim(), passwordText As String = passwordTextBox.Text
 
         If (currentUserRadio.Checked) Then 'Integrated credential
-            taskSettings.SourceSite.UserContextType = SiteCredentialType.IdentifierAssociated
+            taskSettings.SourceSite.UserContextType = SiteCredentialType.UseCurrentContext
             taskSettings.SourceSite.UserContextName = String.Empty
 
         ElseIf (specifiedUserRadio.Checked And SaveCredentialCheckBox.Checked) Then 'Explicit credential and property is saved
 
-            taskSettings.SourceSite.UserContextType = SiteCredentialType.ExplicitCredentials
+            taskSettings.SourceSite.UserContextType = SiteCredentialType.UseStoredProfile
             taskSettings.SourceSite.UserContextName = Identifier
             taskSettings.SourceSite.SaveCredential = SaveCredentialCheckBox.Checked
 
@@ -269,9 +269,9 @@ Partial Public Class SiteCredentialPage
 
         Else
 
-            ' A specified user without saving is stored as OSUser with the name only. The password
+            ' A specified user without saving is stored with the name only. The password
             ' is not kept.
-            taskSettings.SourceSite.UserContextType = SiteCredentialType.OSUser
+            taskSettings.SourceSite.UserContextType = SiteCredentialType.UseCredential
             taskSettings.SourceSite.UserContextName = UserComboBox.Text.Trim
 
         End If
@@ -446,8 +446,8 @@ Partial Public Class SiteCredentialPage
                 siteClient = New SiteServices.SiteClient(networkCredential, ReferenceSelection.ContextFactory.Create())
                 siteConnection = siteClient.OpenSite(siteUrl, "")
 
-            Catch ex As RemoteBrowsing.RemoteException
-                Dim remoteError As RemoteBrowsing.RemoteException
+            Catch ex As RemotingException
+                Dim remoteError As RemotingException
                 remoteError = ex
                 If Not remoteError.InnerException Is Nothing Then
                     ' The SOAP fault detail text is preferred because it carries the server's
