@@ -198,4 +198,66 @@ Public Class ExportWizardTests
         Assert.Equal("Title equals A", Assert.Single(settings.ItemMetadataRules).DisplayRule)
     End Sub
 
+    ' Job 6: the publish wizard's source site page shows a task's stored sign-in: its authentication and the stored
+    ' profile, with the password masked.
+    <Fact>
+    Public Sub SourceSitePageShowsTheTasksStoredProfileMaskedWithItsAuthentication()
+        Dim settings As New TaskSettings()
+        Dim profile As String = "t39-publish-" & Guid.NewGuid().ToString("N")
+        settings.SourceSite.URL = "http://localhost/sites/source"
+        settings.SourceSite.Provider = Pelvera.SharePoint.Remoting.RequestManagement.StsProvider.NtlmOrKerberos
+        settings.SourceSite.AuthenticationMode = Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.Kerberos
+        settings.SourceSite.UseCurrentlyLoggedOnUser = False
+        settings.SourceSite.UserContextName = profile
+        Try
+            AppHost.CredentialStore.AddCredential(profile, "secret")
+            Using page As New ExportWizard.SourceSitePage("SourceSite", settings)
+                page.Load()
+                Assert.Equal(1, Find(Of ComboBox)(page, ExportWizard.Strings2.GetAuthenticationModeBoxName()).SelectedIndex)
+                Assert.Equal(profile, Find(Of ComboBox)(page, ExportWizard.Strings2.GetProfileComboName()).Text)
+                Assert.Equal(ExportWizard.Strings2.GetSavedPasswordMask(), Find(Of TextBox)(page, ExportWizard.Strings2.GetPasswordBoxName()).Text)
+            End Using
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
+    ' Job 6: the publish wizard's destination page shows a task that signs in through the identity manager (the
+    ' PowerShell provider) as its fourth entry, with the signed-in Windows account.
+    <Fact>
+    Public Sub DestinationSitePageShowsTheIdentityManagerSignInAsTheCurrentAccount()
+        Dim settings As New TaskSettings()
+        settings.DestinationSite.URL = "http://localhost/sites/destination"
+        settings.DestinationSite.Provider = Pelvera.SharePoint.Remoting.RequestManagement.StsProvider.PowerShell
+        settings.DestinationSite.UseCurrentlyLoggedOnUser = True
+        Using page As New ExportWizard.DestinationSitePage("DestinationSite", settings)
+            page.Load()
+            Assert.Equal(3, Find(Of ComboBox)(page, "FarmComboBox").SelectedIndex)
+            Assert.Equal(Environment.UserDomainName & "\" & Environment.UserName, Find(Of ComboBox)(page, "UsernameTextBox").Text)
+            Assert.Equal("http://localhost/sites/destination", Find(Of TextBox)(page, "MFAEndPointComboBox").Text)
+        End Using
+    End Sub
+
+    ' Job 6: the App\Export\Ui destination page of a task whose destination signs in with the source's account shows
+    ' the source's stored profile, its password masked.
+    <Fact>
+    Public Sub DestinationPageOfAnInheritedSignInShowsTheSourcesStoredProfile()
+        Dim settings As New TaskSettings()
+        Dim profile As String = "t39-inherited-" & Guid.NewGuid().ToString("N")
+        settings.SourceSite.UserContextType = SiteCredentialType.UseStoredProfile
+        settings.SourceSite.UserContextName = profile
+        settings.DestinationSite.UserContextType = SiteCredentialType.UseInherited
+        Try
+            AppHost.CredentialStore.AddCredential(profile, "secret")
+            Using page As New App.Export.Ui.DestinationSitePage("DestinationSite", settings)
+                page.Load()
+                Assert.True(Find(Of RadioButton)(page, "UserCredentialsRadioButton").Checked)
+                Assert.Equal(profile, Find(Of ComboBox)(page, "UserNameComboBox").Text)
+                Assert.Equal(App.Export.Ui.ResourceStrings.StoredPasswordMask(), Find(Of TextBox)(page, "PasswordTextBox").Text)
+            End Using
+        Finally
+            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
+        End Try
+    End Sub
+
 End Class

@@ -196,3 +196,85 @@ Partial Public Class WizardPageBase
 End Class
 
 End Namespace
+
+Namespace usynL
+
+''' <summary>
+''' The status line a page shows while it works, through the page interface (039's metadata lookup page implements it;
+''' every other page keeps the text here).
+''' </summary>
+Partial Public Interface IWizardPage
+    Property StatusText() As String
+End Interface
+
+Partial Public Class WizardPageBase
+
+    Private pageStatusText As String
+
+    Private Property IWizardPage_StatusText() As String Implements IWizardPage.StatusText
+        Get
+            Return pageStatusText
+        End Get
+        Set(ByVal value As String)
+            pageStatusText = value
+        End Set
+    End Property
+
+End Class
+
+End Namespace
+
+Namespace usynL
+
+''' <summary>
+''' The publish wizard's site pages: an entry's error shown beside it (message first, then the caption) and cleared when
+''' the user changes an entry of the connection (InvalidateMigrationProperties, as ResetState).
+''' </summary>
+Partial Public Class WizardPageBase
+
+    Protected Sub ShowValidationError(ByVal targetControl As Control, ByVal message As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon)
+        ShowError(targetControl, caption, message, buttons, icon)
+    End Sub
+
+    Protected Sub InvalidateMigrationProperties()
+        ClearError()
+    End Sub
+
+End Class
+
+End Namespace
+
+Namespace usynL
+
+''' <summary>The publish wizard's destination page: its subtitle as its designer sets it, and its errors cleared.</summary>
+Partial Public Class WizardPageBase
+
+    Protected Sub SetSubtitle(ByVal text As String)
+        Subtitle = text
+    End Sub
+
+    Protected Sub ClearErrors()
+        ClearError()
+    End Sub
+
+End Class
+
+End Namespace
+
+Namespace WizardFramework
+
+''' <summary>The help topic of an App\Export\Ui page, as its designer sets it (the page's help string).</summary>
+Partial Public Class WizardPageBase
+
+    Public Property HelpKeyword() As String
+        Get
+            Return HelpString
+        End Get
+        Set(ByVal value As String)
+            HelpString = value
+        End Set
+    End Property
+
+End Class
+
+End Namespace
