@@ -26,6 +26,12 @@ namespace Pelvera.SPListX.Exporting.Model
             return Load(taskName, taskName);
         }
 
+        /// <summary>015's task report (App/ImportOptions/ExportReport) loads the task by name and type from a folder so (= Load).</summary>
+        public static TaskSettings LoadTask(string taskName, string taskType, string taskLocation)
+        {
+            return Load(taskName, taskType, taskLocation);
+        }
+
         /// <summary>
         /// The task wizard's settings: the saved task of the name, or new settings of the type for an empty name (Load).
         /// A new task keeps the type as its export mode, which the task windows hand the wizard again to edit it.

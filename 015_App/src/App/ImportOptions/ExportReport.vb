@@ -415,7 +415,7 @@ Public Class ExportReport
             WriteTableStartTag()
             WriteCollapsibleHeader(StringTable.DecodeAt84314Len24())
             WriteTBodyStartTag()
-            If pTar.SearchRuleSettings.searchScopeLevel = Pelvera.SharePoint.Remoting.UI.ScopeLevel.SiteContentSource Then
+            If pTar.SearchRuleSettings.searchScopeLevel = Exporting.Model.SearchRuleSettings.ScopeLevel.SiteContentSource Then
                 WriteGridRow(StringTable.DecodeAt22368Len28(), StringTable.DecodeAt117560Len108())
             Else
                 WriteGridRow(StringTable.DecodeAt22368Len28(), StringTable.DecodeAt116064Len76())
@@ -423,7 +423,7 @@ Public Class ExportReport
             WriteGridRow(StringTable.DecodeAt114934Len58(), IIf(pTar.SearchRuleSettings.TrimDuplicates, StringTable.DecodeAt25292Len6(), StringTable.UncheckedMark()))
             WriteGridRow(StringTable.DecodeAt1728Len48(), IIf(pTar.SearchRuleSettings.EnableStemming, StringTable.DecodeAt25292Len6(), StringTable.UncheckedMark()))
             WriteGridRow(StringTable.DecodeAt113198Len60(), IIf(pTar.SearchRuleSettings.IncludeRelevanceResults, StringTable.DecodeAt25292Len6(), StringTable.UncheckedMark()))
-            If pTar.SearchRuleSettings.SearchEnumeration = Pelvera.SharePoint.Remoting.UI.SearchEnumerationLevel.AllResults Then
+            If pTar.SearchRuleSettings.SearchEnumeration = Exporting.Model.SearchRuleSettings.SearchEnumerationLevel.AllResults Then
                 WriteGridRow(StringTable.DecodeAt28092Len28(), StringTable.DecodeAt200Len38())
             Else
                 WriteGridRow(StringTable.DecodeAt28092Len28(), StringTable.DecodeAt111628Len64())

@@ -168,7 +168,12 @@ namespace Pelvera.SPListX.Exporting.Model
 
             ViewBased = View,
 
-            Metadata = Column
+            Metadata = Column,
+
+            // 015's task report (App/ImportOptions/ExportReport): the list's columns and a list view's columns.
+            List = Column,
+
+            ListView = View
 
         }
 
@@ -222,7 +227,12 @@ namespace Pelvera.SPListX.Exporting.Model
             // 015's wizard page resets the columns to this default (the field's initial value).
             ListFormsOnly = ExportAllUserDefined,
             // 015's column renaming: the renamed columns are picked from the selected ones.
-            WithNewColumnNames = ExportSelected
+            WithNewColumnNames = ExportSelected,
+            // 015's task report: the user-defined (writable) columns, the default view's (non-hidden) columns, the
+            // columns picked in the column browser.
+            IncludeWritableColumnsOnly = ExportAllUserDefined,
+            SelectedColumnsInDefaultView = ExportAll,
+            SelectedColumnsInBrowserView = ExportSelected
 
         }
 
@@ -261,7 +271,12 @@ namespace Pelvera.SPListX.Exporting.Model
             Xml = XML,
 
             // 015's metadata page reads this other version's Excel XML kind (shown as the XML option).
-            Excel_XML = 7
+            Excel_XML = 7,
+
+            // 015's task report: the workbook (2007) and the older workbook kind (which shares its value).
+            Excel2007 = XLSX,
+
+            ExcelPre2007 = XLS
 
         }
 

@@ -32,7 +32,9 @@ namespace Pelvera.SPListX.Exporting.Model
             Url,
             // 015's older batch page names the batch file (0) and the live items (1) so.
             Batch = BatchFile,
-            Live = BrowseMode
+            Live = BrowseMode,
+            // 015's task report: the results previewed and picked live.
+            Preview = BrowseMode
 
         }
 

@@ -86,7 +86,9 @@ namespace Pelvera.SPListX.Exporting.Model
             CurrentList,
             // 015's search options form names these two scopes so.
             FullIndex = AllContentInIndex,
-            CurrentSiteCollection = CurrentSiteAndSubSite
+            CurrentSiteCollection = CurrentSiteAndSubSite,
+            // 015's task report: the index's content source of the SharePoint sites (the whole index).
+            SiteContentSource = AllContentInIndex
         }
         public enum SearchEnumerationLevel
         {

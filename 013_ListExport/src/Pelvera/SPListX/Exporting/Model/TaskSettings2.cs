@@ -226,7 +226,10 @@ namespace Pelvera.SPListX.Exporting.Model
             AllVersion = AllVersions,
             VersionRange = SpecificVersions,
             VersionDateRange = SpecificDateVersions,
-            MajorVersion = MajorVersions
+            MajorVersion = MajorVersions,
+            // 015's task report (App/ImportOptions/ExportReport): no version history (the current file) and a date range.
+            None = LatestVersion,
+            Date = SpecificDateVersions
         }
     }
 
@@ -363,7 +366,13 @@ namespace Pelvera.SPListX.Exporting.Model
             SpecifyViews = ExportSelectedViews,
             SpecifiedView = ExportSelectedViews,
             Selected = ExportSelectedViews,
-            SpecificViews = ExportSelectedViews
+            SpecificViews = ExportSelectedViews,
+            // 015's task report: every view's columns, the default view's columns, no view (the custom columns alone),
+            // the selected views.
+            AllViewColumns = ExportAllViews,
+            AllViewColumnsCustomColumns = ExportDefaultView,
+            CustomColumns = DoNotExportView,
+            SelectedView = ExportSelectedViews
         }
     }
 }
