@@ -56,8 +56,6 @@ Namespace Pelvera.Windows.Application.UI
         CreateThread = CreateNewThreadEverytime
         ' 027's LoadFromFileDialog reads its metadata file on the thread it has (the existing one).
         CurrentThread = ReuseExistingThreadAlways
-        ' 022's task activity window names this one (a new thread).
-        WorkerThread = CreateNewThreadEverytime
         ' 039's item options page: a new thread, like every value but ReuseExistingThreadAlways.
         UseSeparateThread = CreateNewThreadEverytime
         ' 027's SourceBrowserForm runs its folder scans as a long process on a thread of their own.
@@ -73,7 +71,7 @@ Namespace Pelvera.Windows.Application.UI
         Auto = CreateNewThreadEverytime
         ' 027's metadata viewers read their pages so (a new thread).
         SeparateThread = CreateNewThreadEverytime
-        ' 027's App/Scheduling MoveFilesPage loads its items so (a new thread).
+        ' 027's App/Scheduling MoveFilesPage and 022's task activity window load their items so (a new thread).
         WorkerThread = CreateNewThreadEverytime
     End Enum
 
