@@ -123,9 +123,6 @@ Namespace Forms
     Public Class ReportDialog
         Inherits ProductDialog
     End Class
-    Public Class HistoryDialog
-        Inherits ProductDialog
-    End Class
     Public Class ProductInfoDialog
         Inherits ProductDialog
     End Class

@@ -422,7 +422,7 @@ Namespace Forms
             oReport.ShowDialog(Me)
         End Sub
 
-        Private Sub OpenHistoryDialog(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OpenHistoryDialog(ByVal sender As Object, ByVal e As EventArgs) Handles deleteButton.Click, moveUpButton.Click, previewButton.Click
             Dim oHistory As HistoryDialog = New HistoryDialog()
             oHistory.ShowDialog(Me)
         End Sub
