@@ -18,4 +18,17 @@ Public Class WindowDialogsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AboutOpensTheAboutDialogWithTheProductName()
+        Dim title As String = Nothing
+        Using window As New App.TaskTree.MainForm()
+            TaskManagerDialogTests.ClickAndAnswer(Of App.Dialogs.LicenseInfoForm)(window.AboutMenuItem,
+                Sub(about)
+                    title = about.Text
+                    about.Close()
+                End Sub)
+        End Using
+        Assert.EndsWith(Pelvera.Windows.Application.Usage.Product.ShortName, title)
+    End Sub
+
 End Class

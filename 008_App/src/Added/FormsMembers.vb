@@ -123,9 +123,6 @@ Namespace Forms
     Public Class ReportDialog
         Inherits ProductDialog
     End Class
-    Public Class ProductInfoDialog
-        Inherits ProductDialog
-    End Class
     ''' <summary>
     ''' Stand-in for the licence activation dialog of the licensing component: it activates
     ''' nothing and the program stays unlicensed.

@@ -20,10 +20,6 @@ End Class
 
 Namespace TaskTree
 
-    Public Class AboutDialog2
-        Inherits ProductDialog
-    End Class
-
     Public Class SecondDialog
         Inherits ProductDialog
     End Class

@@ -321,7 +321,7 @@ Partial Public Class MainForm
     End Using
   End Sub
 
-  Private Sub OnAboutDialogClick(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub OnAboutDialogClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
     Dim aboutDialog As New AboutDialog2
 
     aboutDialog.ShowDialog(Me)
