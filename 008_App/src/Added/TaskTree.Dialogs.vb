@@ -59,10 +59,9 @@ Namespace TaskTree
     End Class
 End Namespace
 
+''' <summary>The launcher's captioned dialog (Forms.MainForm.OpenBlankDialog); the about dialog is 006's LicenseInfoForm.</summary>
 Public Class AboutDialog
     Inherits ProductDialog
-    Public Sub New()
-    End Sub
     Public Sub New(ByVal caption As String)
         If caption <> "" Then Text = caption
     End Sub

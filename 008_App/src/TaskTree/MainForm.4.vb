@@ -333,7 +333,7 @@ Namespace TaskTree
         End Sub
 
         Private Sub ShowAboutDialog(ByVal sender As Object, ByVal e As EventArgs)
-            Dim aboutForm As AboutDialog = New AboutDialog()
+            Dim aboutForm As App.Dialogs.LicenseInfoForm = New App.Dialogs.LicenseInfoForm()
             aboutForm.ShowDialog()
         End Sub
 
