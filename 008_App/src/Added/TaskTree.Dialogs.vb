@@ -24,10 +24,6 @@ Namespace TaskTree
         Inherits ProductDialog
     End Class
 
-    Public Class ThirdDialog
-        Inherits ProductDialog
-    End Class
-
 
     ''' <summary>Shows the service log names of a task.</summary>
     Public Class ServiceLogNames
