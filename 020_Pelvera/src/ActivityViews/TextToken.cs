@@ -8,7 +8,7 @@ namespace ActivityViews
     /// Text plus its start position and token type. The parameterless constructor leaves Text null
     /// and Index 0.
     /// </summary>
-    public class TextToken
+    public partial class TextToken
     {
         public TextToken()
         {
@@ -41,10 +41,5 @@ namespace ActivityViews
             get { return type; }
             set { type = value; }
         }
-
-        // Text, Index and Type under the names of 022's formula dialog (ActivityLogExport.FormulaDialog).
-        public string CharText { get { return text; } }
-        public int PositionIndex { get { return index; } }
-        public Pelvera.DocKIT.Controls.TextTokenType TextTokenType { get { return type; } }
     }
 }

@@ -226,6 +226,50 @@ Namespace Pelvera.SharePoint.Remoting.Search
         xml
         TIFF
         Mypage
+        ' 015's advanced search rule page's kinds (searches by a property of the items), values of their own.
+        CustomCondition
+        ContentTypeSearch
+        TitleSearch
+        AddedSearch
+        ModifiedSearch
+        ModificationById
+        SharedWith
+        CheckedOutTo
+        Approval
+        Createdby
+        Modifiedby
+        CheckedoutBy
+        Audience
+        AddedById
+        AllVersionsSearch
+        ReadableString
+        ReadableStringandType
+        Path
+        ContentClassSearch
+        OnlyFileExtension
+        WorkflowInstanceId
+        Rank
+        ' 015's search rule editor's result kinds (all content under its name; the others values of their own).
+        All = AllResults
+        Solution = 73
+        Web
+        DocumentCenter
+        Package
+        Assembly
+        PersonalSite
+        ListItem
+        Generic
+        PageLayout
+        SearchSite
+        SiteDefinition
+        CatalogProduct
+        Resource
+        List
+        WorkspaceTemplate
+        LinkResult
+        PeopleResult
+        UserProfile
+        Folder
     End Enum
 
 End Namespace
@@ -269,6 +313,8 @@ Namespace Pelvera.SharePoint.Remoting.UI
         AllContentInIndex
         ' 015's items editor names the whole index the tenant's.
         Tenant = AllContentInIndex
+        ' 015's task report: the site's content source (a scope of its own).
+        SiteContentSource = 2
     End Enum
 
     Public Enum SearchEnumerationLevel
@@ -276,6 +322,7 @@ Namespace Pelvera.SharePoint.Remoting.UI
         ItemsOnly
         ' 015's items editor: the child sites are enumerated (All), or none of the structure (the current folder's items).
         AllChildSites = All
+        AllResults = All
         None = ItemsOnly
         CurrentFolder = ItemsOnly
     End Enum
