@@ -12,6 +12,9 @@ namespace Pelvera.Dockit
 		No_PermissionsToTheDocumentLibraryRoothasToBeGrantedOrTakenaway = DonotGrantPermissions,
 		// The names of 027's App/Credentials PermissionsPage (its twin is PermissionOptionsPage too).
 		Document_Folder_Level_Permission = GrantPermissionsToSourceUsers,
-		Existing_Document_Lib_Permission = DonotGrantPermissions
+		Existing_Document_Lib_Permission = DonotGrantPermissions,
+		// The names of 027's SharePointConnection PermissionsForm (the share-permission options of a task).
+		AddPermissions = Always,
+		DoNotAddPermissions = OnlyIfavailable
 	}
 }

@@ -10,6 +10,9 @@ namespace Pelvera.Dockit
 		Share = AssignShare,
 		// The names of 027's App/Credentials PermissionsPage (its twin is PermissionOptionsPage too).
 		UseDefaultSharePermission = Ntfs,
-		UseExistingSharePermission = Share
+		UseExistingSharePermission = Share,
+		// The names of 027's SharePointConnection PermissionsForm (the share-permission options of a task).
+		AssignNTFSPermissions = AssignNTFS,
+		AssignSharePermissions = AssignShare
 	}
 }
