@@ -19,6 +19,8 @@ Namespace Pelvera.Windows.Application.UI
         Curly = FlowerBraces
         ' and its version options page CurlyBraces.
         CurlyBraces = FlowerBraces
+        ' 027's App/Credentials CheckOutOptionsPage names the square brackets so.
+        SquaredOpenCloseMacroFieldParenthesis = SquareBrackets
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
