@@ -10,12 +10,9 @@ Namespace NameRules
             Return name.IndexOfAny(System.IO.Path.GetInvalidFileNameChars()) < 0
         End Function
 
-        ''' <summary>
-        ''' The rename dialog's character check (RenameDocumentForm, its only caller): as that caller reads it, False when
-        ''' the name holds a character that a file name may not hold (the dialog then shows its invalid-characters message).
-        ''' </summary>
+        ''' <summary>The rename dialog's character check (RenameDocumentForm): True when the name holds a character that a file name may not hold.</summary>
         Public Shared Function InvalidCharsExist(ByVal name As String) As Boolean
-            Return IsValidName(name)
+            Return Not IsValidName(name)
         End Function
     End Class
 End Namespace

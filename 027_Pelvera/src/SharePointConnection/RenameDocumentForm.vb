@@ -78,7 +78,7 @@ Public Class RenameDocumentForm
         ElseIf strDestinationName.Contains(TaskWizard.UiText.dlm()) Then
             MessageBox.Show(TaskWizard.UiText.dlq(), TaskWizard.UiText.eon(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ' Check for invalid characters
-        ElseIf NameRules.PathRules.InvalidCharsExist(strDestinationName) = False Then
+        ElseIf NameRules.PathRules.InvalidCharsExist(strDestinationName) Then
             MessageBox.Show(Me, String.Format(TaskWizard.UiText.dlr(), TaskWizard.UiText.dls()), TaskWizard.UiText.eon(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ' All validations have passed
