@@ -105,8 +105,8 @@ Public Class CheckWebServiceExistenceDialog
             ' agent is reported as not running.
             Dim disableCustomPort As String = String.Empty
             Try
-                processStatusUpdater.Start = True
-                processStatusUpdater.Text = "Verifying whether Web Service and XPlica Migrator Agent(s) exist at specified address..."
+                processStatusUpdater.ProgressMarquee = True
+                processStatusUpdater.UpdateStatus("Verifying whether Web Service and XPlica Migrator Agent(s) exist at specified address...")
 
                 ' Both start at zero, so an index outside 0 to 3 keeps these zero values.
                 Dim Policy As SPAuthenticationMode = 0
@@ -143,8 +143,8 @@ Public Class CheckWebServiceExistenceDialog
                 End If
                 If _hasXPlicaServices Then
                     Try
-                        processStatusUpdater.Start = True
-                        processStatusUpdater.Text = "Checking Migrator Agents status..."
+                        processStatusUpdater.ProgressMarquee = True
+                        processStatusUpdater.UpdateStatus("Checking Migrator Agents status...")
 
                         If Not disableCustomPort = String.Empty Then
 
@@ -184,7 +184,7 @@ Public Class CheckWebServiceExistenceDialog
             End Try
         Finally
             ' Always clears the progress state, even when the check throws.
-            processStatusUpdater.Start = False
+            processStatusUpdater.ProgressMarquee = False
         End Try
     End Sub
     Private Sub VerifyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VerifyButton.Click

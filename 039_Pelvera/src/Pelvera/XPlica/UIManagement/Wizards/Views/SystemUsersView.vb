@@ -624,7 +624,7 @@ Public Class SystemUsersView
     End Sub
 
     Private Sub btnCheckWebService_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCheckWebService.Click
-        Dim dlgCheckWebService As New CheckWebServiceExistenceDialog
+        Dim dlgCheckWebService As New Pelvera.XPlica.UIManagement.Dialogs.CheckWebServiceExistenceDialog
         dlgCheckWebService.ShowDialog(Me)
     End Sub
 
