@@ -7,7 +7,7 @@ Partial Public Class DestinationSitePage
     Implements usynL.IWizardPage
 
     Private m_taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
-    Private dest As __n9571a7e38acef1757c493517.SiteConnection
+    Private dest As SiteConnection
     Private _temp As String
     Private m_provider As StsProvider = StsProvider.None
     Private WithEvents processStatusUpdater As New usynL.ProgressReporter(True)
@@ -82,7 +82,7 @@ Partial Public Class DestinationSitePage
         End Get
     End Property
 
-    Public ReadOnly Property SiteContext() As __n9571a7e38acef1757c493517.SiteConnection
+    Public ReadOnly Property SiteContext() As SiteConnection
         Get
             Return dest
         End Get
@@ -291,10 +291,10 @@ Partial Public Class DestinationSitePage
             Me.m_taskSettings.DestinationSite.UseCurrentlyLoggedOnUser = False
             Me.m_taskSettings.DestinationSite.UserContextName = Environment.UserDomainName & "\" & Environment.UserName
             Me.m_taskSettings.DestinationSite.SaveCredential = False
-            Me.m_taskSettings.DestinationSite.IsDeviceEnabledSite = isDeviceEnabledSite
+            Me.m_taskSettings.DestinationSite.HasSharedCredentials = isDeviceEnabledSite
         Else
             Me.m_taskSettings.DestinationSite.Provider = StsProvider.Default
-            Me.m_taskSettings.DestinationSite.IsDeviceEnabledSite = False
+            Me.m_taskSettings.DestinationSite.HasSharedCredentials = False
             Select Case AuthenticationModeComboBox.SelectedIndex
                 Case 0
                     Me.m_taskSettings.DestinationSite.AuthenticationMode = SPAuthenticationMode.Classic

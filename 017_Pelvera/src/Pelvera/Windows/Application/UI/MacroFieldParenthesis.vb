@@ -71,6 +71,8 @@ Namespace Pelvera.Windows.Application.UI
         Auto = CreateNewThreadEverytime
         ' 027's metadata viewers read their pages so (a new thread).
         SeparateThread = CreateNewThreadEverytime
+        ' 027's App/Scheduling MoveFilesPage and 022's task activity window load their items so (a new thread).
+        WorkerThread = CreateNewThreadEverytime
     End Enum
 
 End Namespace
