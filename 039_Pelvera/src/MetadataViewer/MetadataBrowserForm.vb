@@ -69,7 +69,7 @@ Partial Public Class MetadataBrowserForm
     ''' Property for the connection object
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property Source As bEd5BZ.MetadataConnection
+    Public Property Source As Pelvera.XPlica.Exporting.Model.IDataFilePageable
     ''' <summary>
     ''' Property indicating count calculation
     ''' </summary>
@@ -247,7 +247,7 @@ Partial Public Class MetadataBrowserForm
                     Source.ReadPage(currentpage, ROWSPERPAGE)
                     ' CType throws if Source is not a MetadataTableSource; the Catch logs it and
                     ' the grid stays empty.
-                    resultTableValue = CType(Source, bEd5BZ.MetadataTableSource).ContentTable
+                    resultTableValue = CType(Source, Pelvera.XPlica.Exporting.Model.IDataFileReadable).ContentTable
                 End If
                 OkButton.Visible = False
                 StorageLabel.Visible = False

@@ -1,0 +1,63 @@
+' The members that MetadataViewer.MetadataBrowserForm calls under hashed names and no file holds. The form is part 027's
+' SharePointConnection/MetadataForm in another version (the same paged grid over a data file reader), so each name is
+' the member that form calls at the same place: the progress reporter's run, busy bar, status with percentage, cancel
+' button and status window, the run's key, and the grid's painting lock and column fit.
+Namespace usynL
+
+    Partial Public Class ProgressReporter
+
+        ''' <summary>Starts a run with the screen's key (MetadataForm: StartProcess).</summary>
+        Public Sub __n8ac99317c1eaf9a81127e756(ByVal sender As Object, ByVal key As String, ByVal args As Object)
+            Run(sender, key, args)
+        End Sub
+
+        ''' <summary>A running bar while the row count is unknown (MetadataForm: MarqueeStyle).</summary>
+        Public Sub __n31a2719482419b0b956ec4ca(ByVal marquee As Boolean)
+            ProgressMarquee = marquee
+        End Sub
+
+        ''' <summary>The status text and percentage (MetadataForm: OnProcessStatusUpdate).</summary>
+        Public Sub __na8681e1addc28b345904a4d2(ByVal statusText As String, ByVal percent As Integer)
+            UpdateStatus(statusText, percent)
+        End Sub
+
+        ''' <summary>Whether the status window's Cancel is on (MetadataForm: CanCancel).</summary>
+        Public Sub __nf0af8cc65dc0498c2851cd99(ByVal enabled As Boolean)
+            CancelEnabled = enabled
+        End Sub
+
+        ''' <summary>The status window (MetadataForm: UpdaterUI).</summary>
+        Public Function __n225c919d3a5af953c53f6bef() As System.Windows.Forms.Form
+            Return Dialog
+        End Function
+
+    End Class
+
+    Partial Public Class StatusEventArgs
+
+        ''' <summary>The key the run was started with (the page the screen moves to).</summary>
+        Public Function jpY74() As String
+            Return Key
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace AppHost
+
+    Partial Public NotInheritable Class GridHelper
+
+        ''' <summary>Stops the grid's painting while it is filled (MetadataForm: SuspendDrawing).</summary>
+        Public Shared Sub Sz1ySZ(ByVal grid As System.Windows.Forms.DataGridView)
+            BeginGridUpdate(grid)
+        End Sub
+
+        ''' <summary>Fits the columns to their contents (MetadataForm: FitColumnWidths).</summary>
+        Public Shared Sub __n7a91232eaadbc23fdccf0215(ByVal grid As System.Windows.Forms.DataGridView)
+            AutoResizeColumns(grid)
+        End Sub
+
+    End Class
+
+End Namespace
