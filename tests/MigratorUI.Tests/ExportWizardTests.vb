@@ -260,4 +260,28 @@ Public Class ExportWizardTests
         End Try
     End Sub
 
+    ' Job 2: the publish wizard's SharePoint options page saves its Keep/Replace choices as the engine's conflict settings.
+    <Fact>
+    Public Sub SharePointOptionsPageSavesItsKeepAndReplaceChoicesAsTheEnginesConflictSettings()
+        Dim settings As New TaskSettings()
+        Using page As New ExportWizard.SharePointOptionsPage("SharePointOptions", settings)
+            page.Load()
+            page.WebPartsCheck.Checked = True
+            page.KeepWebpartsRadio.Checked = True
+            page.WorkflowsCheck.Checked = True
+            page.WorkflowTypeThirdRadio.Checked = True
+            page.ReplaceWorkflowsRadio.Checked = True
+            page.ExportAlertsCheck.Checked = True
+            page.AlertsKeepRadio.Checked = True
+            page.Save()
+        End Using
+
+        Assert.Equal(WebParts.ExistingWebpartSettings.Retain, settings.Webparts.webPartAction)
+        Assert.Equal(SPContentOptions.WorkflowSettings.Migrate, settings.SharePointContentOptions.WorkflowOption)
+        Assert.Equal(SPContentOptions.WorkflowTypes.None, settings.SharePointContentOptions.WorkflowType)
+        Assert.Equal(SPContentOptions.WorkflowsConflict.Replace, settings.SharePointContentOptions.ExistingWorkflows)
+        Assert.Equal(SPContentOptions.AlertOptions.Migrate, settings.SharePointContentOptions.AlertOption)
+        Assert.Equal(SPContentOptions.AlertsConflict.Merge, settings.SharePointContentOptions.ExistingAlerts)
+    End Sub
+
 End Class

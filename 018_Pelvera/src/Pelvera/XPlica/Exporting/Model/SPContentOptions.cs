@@ -45,7 +45,11 @@ namespace Pelvera.XPlica.Exporting.Model
             Migrate = 1,
             // The names that 039's task wizard pages use.
             DoesMigrateAlerts = Migrate,
-            DontMigrateAlerts = DoNotMigrate
+            DontMigrateAlerts = DoNotMigrate,
+            // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+            // Replace and Skip; a name with no meaning here is a value of its own).
+            Do = Migrate,
+            DoNothing = DoNotMigrate
         }
 
         public enum AlertsConflict
@@ -54,7 +58,12 @@ namespace Pelvera.XPlica.Exporting.Model
             Merge = 1,
             Replace = 2,
             // The names that 039's task wizard pages use (Askme: the choice is left to the run).
-            Askme
+            Askme,
+            // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+            // Replace and Skip; a name with no meaning here is a value of its own).
+            Update = Merge,
+            Copy = Replace,
+            Override = Skip
         }
 
         public enum WorkflowSettings
@@ -63,7 +72,11 @@ namespace Pelvera.XPlica.Exporting.Model
             Migrate = 1,
             // The names that 039's task wizard pages use.
             DoesMigrateWorkflows = Migrate,
-            DontMigrateAnyWorkflows = DoNotMigrate
+            DontMigrateAnyWorkflows = DoNotMigrate,
+            // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+            // Replace and Skip; a name with no meaning here is a value of its own).
+            Do = Migrate,
+            DoNothing = DoNotMigrate
         }
 
         public enum WorkflowTypes
@@ -80,7 +93,12 @@ namespace Pelvera.XPlica.Exporting.Model
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             SiteWorkflow = Site,
             ListWorkflow = List,
-            WorkflowHistory = 4
+            WorkflowHistory = 4,
+            // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+            // Replace and Skip; a name with no meaning here is a value of its own).
+            DoNothing = None,
+            SharePoint2007 = 5,
+            SharePoint2010 = 6
         }
 
         /// <summary>
@@ -91,7 +109,11 @@ namespace Pelvera.XPlica.Exporting.Model
             Skip = 0,
             Replace = 1,
             // The names that 039's task wizard pages use (Askme: the choice is left to the run).
-            Askme
+            Askme,
+            // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+            // Replace and Skip; a name with no meaning here is a value of its own).
+            Update = Skip,
+            Copy = Replace
         }
     }
 }

@@ -39,7 +39,11 @@ namespace Pelvera.XPlica.Exporting.Model
             Export = Migrate,
             // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
-            None = 2
+            None = 2,
+            // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+            // Replace and Skip; a name with no meaning here is a value of its own).
+            Add = Migrate,
+            DoNothing = DoNotMigrate
         }
 
         public enum HomePageOptions
@@ -51,7 +55,11 @@ namespace Pelvera.XPlica.Exporting.Model
             DontMigrateHomePages = DestinationDefault,
             // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
-            None = 2
+            None = 2,
+            // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+            // Replace and Skip; a name with no meaning here is a value of its own).
+            Add = AssignFromSource,
+            DoNothing = DestinationDefault
         }
 
         public enum ThemeOptions
@@ -65,7 +73,11 @@ namespace Pelvera.XPlica.Exporting.Model
             Export = Migrate,
             // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
-            None = 2
+            None = 2,
+            // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+            // Replace and Skip; a name with no meaning here is a value of its own).
+            Add = Migrate,
+            DoNothing = DoNotMigrate
         }
     }
         /// <summary>

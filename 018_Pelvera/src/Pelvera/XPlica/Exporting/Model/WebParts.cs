@@ -27,7 +27,11 @@ namespace Pelvera.XPlica.Exporting.Model
 			DoNotMigrate,
 		    // The names that 039's task wizard pages use.
 		    MigrateWebparts = Migrate,
-		    DontMigrateWebparts = DoNotMigrate
+		    DontMigrateWebparts = DoNotMigrate,
+		    // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+		    // Replace and Skip; a name with no meaning here is a value of its own).
+		    Add = Migrate,
+		    DoNothing = DoNotMigrate
 		}
 
         /// <summary>
@@ -80,7 +84,12 @@ namespace Pelvera.XPlica.Exporting.Model
             /// </summary>
             Retain,
             // The names that 039's task wizard pages use (Askme: the choice is left to the run).
-            AskMe
+            AskMe,
+            // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
+            // Replace and Skip; a name with no meaning here is a value of its own).
+            DoNothing = Retain,
+            Update = Replace,
+            Override = Close
         }
 		/// <summary>
 		/// Unlike the fields below, the WebpartOptions fields have no initializer and take the
