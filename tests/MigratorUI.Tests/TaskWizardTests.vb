@@ -3,8 +3,8 @@ Imports System.Windows.Forms
 Imports Pelvera.XPlica.Exporting.Model
 Imports Pelvera.XPlica.UIManagement
 
-' Job 1 of the migrator UI (039): the task wizard as the start opens it through the migrator's TaskWizardManager
-' (LibraryTaskWizard with the manager as its WizardBaseObject). The program data root is a folder of this test's own.
+' Job 2 of the migrator UI (039): the task wizard as the start opens it (job 1 through the start itself: StartTests.vb),
+' here LibraryTaskWizard with the migrator's TaskWizardManager as its WizardBaseObject, as ShowWizard makes it. The program data root is a folder of this test's own.
 Public Class TaskWizardTests
     Implements IDisposable
 
@@ -16,29 +16,6 @@ Public Class TaskWizardTests
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", _folder)
         Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
         writer.ErrorLogPath = Path.GetTempPath()
-    End Sub
-
-    <Fact>
-    Public Sub NewDefaultTaskIsNamedOnItsLastPageAndFinishSavesIt()
-        Dim manager As New TaskWizardManager With {.TaskName = "", .TaskType = "Default", .IsNewTask = True}
-        Using wizard As New Wizards.LibraryTaskWizard()
-            wizard.WizardBaseObject = manager
-            wizard.Show()
-            Assert.IsType(Of Wizards.Navigators.DefaultTaskNavigator)(wizard.Navigator)
-            Assert.NotEmpty(wizard.Controls.Find("UrlTextBox", True))
-
-            ' Leaving the credential page connects both sites through the request-parity check (hidden key values):
-            ' the test begins behind it, on the task settings page, as the navigator activates it.
-            CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView("TaskSettingsViewName")
-            wizard.Controls.Find("txtExportTaskName", True)(0).Text = "WizardJob1"
-            DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
-            Assert.Equal(DialogResult.OK, wizard.DialogResult)
-        End Using
-
-        Assert.Equal("WizardJob1", manager.TaskName)
-        Dim saved As TaskSettings = TaskSettings.GetTaskLevelSetting("WizardJob1", "Default")
-        Assert.Equal("WizardJob1", saved.TaskName)
-        Assert.Equal("Default", saved.TaskType)
     End Sub
 
     ' Job 2 (bulk task): a task type other than "Default"/"BatchTask" opens the bulk navigator, whose first page shows

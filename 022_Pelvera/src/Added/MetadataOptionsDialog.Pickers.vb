@@ -22,13 +22,3 @@ Namespace Pelvera.DMS.Providers
     End Class
 
 End Namespace
-
-Friend Module winApplication
-
-    Friend ReadOnly Property Mode As Boolean
-        Get
-            Return False
-        End Get
-    End Property
-
-End Module

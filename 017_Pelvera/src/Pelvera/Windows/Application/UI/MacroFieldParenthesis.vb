@@ -56,6 +56,9 @@ Namespace Pelvera.Windows.Application.UI
         CreateThread = CreateNewThreadEverytime
         ' 027's LoadFromFileDialog reads its metadata file on the thread it has (the existing one).
         CurrentThread = ReuseExistingThreadAlways
+        ' 022's task activity window names this one (a new thread).
+        ' 027's App/Scheduling MoveFilesPage loads its items so (a new thread).
+        WorkerThread = CreateNewThreadEverytime
         ' 039's item options page: a new thread, like every value but ReuseExistingThreadAlways.
         UseSeparateThread = CreateNewThreadEverytime
         ' 027's SourceBrowserForm runs its folder scans as a long process on a thread of their own.
