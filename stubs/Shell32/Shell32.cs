@@ -1,18 +1,20 @@
 // Stand-in for the Windows shell's automation library (the Shell32 COM types): the members 010's FileHelper.GetShellProperties
 // and 027's SelectItemsDialog (its desktop items) call, as declarations. Their implementation is the Windows shell, which is not rebuilt; FileHelper creates the shell
-// object from its class id, which has no class here, so the call fails where it would on a machine without the shell.
+// object from its class id, which has no class here, and the shell object's calls fail, as on a machine without the shell.
 using System.Collections;
-using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 
 namespace Shell32
 {
-    /// <summary>The shell application object (created through its coclass, ShellClass).</summary>
-    [ComImport, Guid("D8F015C0-C278-11CE-A49E-444553540000"), CoClass(typeof(ShellClass))]
-    public interface Shell
+    /// <summary>The shell application object. Its work is the Windows shell, which is not here: every call fails as it
+    /// does on a machine without the shell.</summary>
+    public class Shell
     {
         /// <summary>The shell folder of a path.</summary>
-        Folder NameSpace(object vDir);
+        public virtual Folder NameSpace(object vDir)
+        {
+            throw new COMException("The Windows shell is not available.");
+        }
     }
 
     /// <summary>A shell folder: its items and the detail columns the shell shows for them.</summary>
@@ -33,14 +35,6 @@ namespace Shell32
     public interface FolderItem2
     {
         string Name { get; }
-    }
-
-    /// <summary>The shell's class: a COM class of Windows, so creating it fails where the shell is not registered.</summary>
-    [ComImport, Guid("13709620-C279-11CE-A49E-444553540000")]
-    public class ShellClass : Shell
-    {
-        [MethodImpl(MethodImplOptions.InternalCall)]
-        public virtual extern Folder NameSpace(object vDir);
     }
 
     /// <summary>An item of a shell folder, as the desktop's items are enumerated.</summary>

@@ -10,9 +10,10 @@ namespace Pelvera.Dockit
 		// The names of 027's App/Scheduling PermissionsPage (the other version's twin of PermissionOptionsPage).
 		Yes_GrantsDestinationuserloggedInivefullrightstotheDocumentLibrariesrootanditscontent = GrantPermissionsToSourceUsers,
 		No_PermissionsToTheDocumentLibraryRoothasToBeGrantedOrTakenaway = DonotGrantPermissions,
-		// The names of 027's App/Credentials PermissionsPage (its twin is PermissionOptionsPage too).
-		Document_Folder_Level_Permission = GrantPermissionsToSourceUsers,
-		Existing_Document_Lib_Permission = DonotGrantPermissions,
+		// The names of 027's App/Credentials PermissionsPage (its twin is PermissionOptionsPage too): its "No" radio stands
+		// for Document_Folder_Level_Permission, "Yes" for Existing_Document_Lib_Permission (PermissionsPage.vb Update).
+		Document_Folder_Level_Permission = DonotGrantPermissions,
+		Existing_Document_Lib_Permission = GrantPermissionsToSourceUsers,
 		// The names of 027's SharePointConnection PermissionsForm (the share-permission options of a task).
 		AddPermissions = Always,
 		DoNotAddPermissions = OnlyIfavailable
