@@ -20,25 +20,15 @@ namespace Pelvera.SPListX.Exporting.Model
 
 namespace Pelvera.SPListX.Exporting.Model
 {
-    /// <summary>The task's kind as 015's folder page compares it (ExportTask.ExportTaskType).</summary>
+    /// <summary>
+    /// The task's kind as 015's folder page names it (ExportTask.ExportTaskType); the task's type itself is the
+    /// task base's TaskType, its export mode's name (the page compares the two by name).
+    /// </summary>
     public static class ExportTask
     {
         public enum ExportTaskType
         {
             Sites = 1
-        }
-    }
-
-    public partial class TaskSettings
-    {
-        /// <summary>The task's kind named by its export mode (no kind of that name: the default value).</summary>
-        public ExportTask.ExportTaskType TaskType
-        {
-            get
-            {
-                ExportTask.ExportTaskType taskType;
-                return System.Enum.TryParse(GetExportMode(), true, out taskType) ? taskType : default(ExportTask.ExportTaskType);
-            }
         }
     }
 }

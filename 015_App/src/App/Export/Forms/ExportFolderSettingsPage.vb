@@ -221,7 +221,7 @@ Partial Friend Class ExportFolderSettingsPage
 
             ' Sites tasks keep the search folder controls but disable the top-level folder choice.
             ' All other task types hide the search folder controls instead.
-            If m_ExportTask.TaskType = ExportTask.ExportTaskType.Sites Then
+            If String.Equals(m_ExportTask.TaskType, ExportTask.ExportTaskType.Sites.ToString(), StringComparison.OrdinalIgnoreCase) Then
                 'Disable the Lists or Libraries level options
                 Me.CreateTopLevelFolderLabel.Enabled = False
                 Me.TopLevelFolderPanel.Enabled = False
