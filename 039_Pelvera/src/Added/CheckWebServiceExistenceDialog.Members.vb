@@ -90,12 +90,9 @@ Namespace AppHost
         Private Sub New()
         End Sub
 
-        ''' <summary>
-        ''' The site addresses the user opened before, which complete a typed host name. Their reader (032's
-        ''' App.Caching.UrlValidator.ListCachedUrls, the browser's URL history) is out of 032's build, so there are none.
-        ''' </summary>
+        ''' <summary>The site addresses the user opened before, which complete a typed host name (the URL history).</summary>
         Public Shared Function GetProfiles() As List(Of String)
-            Return New List(Of String)()
+            Return SiteHistory.GetSiteUrls()
         End Function
 
     End Class
