@@ -284,4 +284,85 @@ Public Class ExportWizardTests
         Assert.Equal(SPContentOptions.AlertsConflict.Merge, settings.SharePointContentOptions.ExistingAlerts)
     End Sub
 
+    ' Job 2: the publish wizard's date page saves the task's date choices into the task's column mapping template, where
+    ' the engine reads them.
+    <Fact>
+    Public Sub DateImportPageSavesTheDateChoicesIntoTheTasksMappingTemplate()
+        Dim settings As New TaskSettings()
+        settings.Lookup.ColumnMappingTemplate = "t39-dates-" & Guid.NewGuid().ToString("N")
+        Try
+            Using page As New ExportWizard.DateImportPage("Dates", settings)
+                page.Navigator = New ExportTaskHost(settings)
+                page.Load()
+                page.FileCreatedCheck.Checked = True
+                page.FolderModifiedCheck.Checked = False
+                page.Save()
+            End Using
+
+            Dim template As Pelvera.XPlica.MappingSettings = Pelvera.XPlica.MappingSettings.CreateInstance(settings.Lookup.ColumnMappingTemplate, False)
+            Assert.True(template.MetadataSettings.ImportFileCreatedDate)
+            Assert.False(template.MetadataSettings.ImportFolderModifiedDate)
+        Finally
+            Pelvera.XPlica.MappingSettings.CreateInstance(settings.Lookup.ColumnMappingTemplate, False).DeleteTemplate(settings.Lookup.ColumnMappingTemplate, False)
+        End Try
+    End Sub
+
+    ' The publish wizard's navigator as the pages see it (its own, App/ExportTasks ExportTaskView, is not built): the
+    ' task's settings.
+    Private NotInheritable Class ExportTaskHost
+        Implements Pelvera.Windows.Application.UI.INavigator, ActivityLogExport.IExportTaskHost
+
+        Private settings As TaskSettings
+
+        Public Sub New(ByVal settings As TaskSettings)
+            Me.settings = settings
+        End Sub
+
+        Public Property TaskSettings() As TaskSettings Implements ActivityLogExport.IExportTaskHost.TaskSettings
+            Get
+                Return settings
+            End Get
+            Set(ByVal value As TaskSettings)
+                settings = value
+            End Set
+        End Property
+        Public ReadOnly Property SourceCredential() As System.Net.ICredentials Implements ActivityLogExport.IExportTaskHost.SourceCredential
+        Public ReadOnly Property DestinationCredential() As System.Net.ICredentials Implements ActivityLogExport.IExportTaskHost.DestinationCredential
+        Public Property HasXPlicaServices() As Boolean Implements ActivityLogExport.IExportTaskHost.HasXPlicaServices
+        Public Property HasSourceXPlicaServices() As Boolean Implements ActivityLogExport.IExportTaskHost.HasSourceXPlicaServices
+        Public Property SourceWeb() As Pelvera.SharePoint.Remoting.SPWeb Implements usynL.IViewHost.SourceWeb
+        Public Property DestinationWeb() As Pelvera.SharePoint.Remoting.SPWeb Implements usynL.IViewHost.DestinationWeb
+        Public Property IsDirty() As Boolean Implements Pelvera.Windows.Application.UI.INavigator.IsDirty
+        Public ReadOnly Property NextViewName() As String = "" Implements Pelvera.Windows.Application.UI.INavigator.NextViewName
+        Public ReadOnly Property PreviousViewName() As String = "" Implements Pelvera.Windows.Application.UI.INavigator.PreviousViewName
+        Public ReadOnly Property IsCalledByInvalidateRequest() As Boolean Implements Pelvera.Windows.Application.UI.INavigator.IsCalledByInvalidateRequest
+        Public Function CanMoveNext() As Boolean Implements Pelvera.Windows.Application.UI.INavigator.CanMoveNext
+            Return False
+        End Function
+        Public Function CanMoveBack() As Boolean Implements Pelvera.Windows.Application.UI.INavigator.CanMoveBack
+            Return False
+        End Function
+        Public Function CanCancel() As Boolean Implements Pelvera.Windows.Application.UI.INavigator.CanCancel
+            Return True
+        End Function
+        Public Function CanFinish() As Boolean Implements Pelvera.Windows.Application.UI.INavigator.CanFinish
+            Return True
+        End Function
+        Public Function Navigate(ByVal navigateValue As String) As Boolean Implements Pelvera.Windows.Application.UI.INavigator.Navigate
+            Return False
+        End Function
+        Public Function GetActiveView() As Pelvera.Windows.Application.UI.IView Implements Pelvera.Windows.Application.UI.INavigator.GetActiveView
+            Return Nothing
+        End Function
+        Public Function GetActiveWizardViewTransition() As Pelvera.Windows.Application.UI.IWizardViewTransition Implements Pelvera.Windows.Application.UI.INavigator.GetActiveWizardViewTransition
+            Return Nothing
+        End Function
+        Public Sub ActivateView(ByVal viewName As String) Implements Pelvera.Windows.Application.UI.INavigator.ActivateView
+        End Sub
+        Public Sub DeactivateCurrentView() Implements Pelvera.Windows.Application.UI.INavigator.DeactivateCurrentView
+        End Sub
+        Public Sub SendInvalidateRequest(ByVal view As Pelvera.Windows.Application.UI.IWizardViewTransition) Implements Pelvera.Windows.Application.UI.INavigator.SendInvalidateRequest
+        End Sub
+    End Class
+
 End Class

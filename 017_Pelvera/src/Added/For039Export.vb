@@ -278,3 +278,16 @@ Partial Public Class WizardPageBase
 End Class
 
 End Namespace
+
+Namespace usynL
+
+''' <summary>The publish wizard's date page tells the navigator that its settings changed.</summary>
+Partial Public Class WizardPageBase
+
+    Protected Sub NotifyDirty()
+        NotifyStateChanged()
+    End Sub
+
+End Class
+
+End Namespace

@@ -6,9 +6,9 @@ Namespace ExportWizard
 Friend Class DateImportPage
     Implements usynL.IWizardPage
 
-    Private lookupSettings As Pelvera.XPlica.Model.TaskLookup
+    Private lookupSettings As TaskLookup
 
-    Private currentLookup As Pelvera.XPlica.Model.TaskLookup
+    Private currentLookup As TaskLookup
 
     Private currentSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
 

@@ -136,7 +136,11 @@ namespace Pelvera.XPlica
         TakeFromSingleColumn = ExternalColumn,
         Source = SharePointColumn,
         DoNotMigrate = NotApplicable,
-        TakeFromList = 5
+        TakeFromList = 5,
+        // The names that 039's publish wizard date page uses: the date from a column of the metadata file, and the
+        // current date (a value of its own: no date of the source or the file is set).
+        CreatedDate = ExternalColumn,
+        CurrentDate = 6
     }
 
     /// <summary>
@@ -172,7 +176,11 @@ namespace Pelvera.XPlica
         TakeFromSingleColumn = ExternalColumn,
         Source = SharePointColumn,
         DoNotMigrate = NotApplicable,
-        TakeFromList = 5
+        TakeFromList = 5,
+        // The names that 039's publish wizard date page uses: the date from a column of the metadata file, and the
+        // current date (a value of its own: no date of the source or the file is set).
+        CreatedDate = ExternalColumn,
+        CurrentDate = 6
     }
 
     /// <summary>
