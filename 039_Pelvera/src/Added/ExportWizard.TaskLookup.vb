@@ -27,8 +27,11 @@ Namespace ExportWizard
             End Get
         End Property
 
+        ''' <summary>A task without a template has nowhere the engine reads the dates from: nothing is written.</summary>
         Private Sub SaveTemplate()
-            template.Save()
+            If lookup.ColumnMappingTemplate <> "" Then
+                template.Save()
+            End If
         End Sub
 
         Public ReadOnly Property MetadataFile() As String
