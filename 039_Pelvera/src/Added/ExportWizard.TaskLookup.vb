@@ -192,12 +192,18 @@ Namespace ExportWizard
 
     End Class
 
-    ''' <summary>The task's type, as the date page asks for it.</summary>
+    ''' <summary>The task's type and name, as the date and content type pages ask for them.</summary>
     Friend Module TaskSettingsValues
 
         <System.Runtime.CompilerServices.Extension()>
         Friend Function GetTaskType(ByVal settings As Pelvera.XPlica.Exporting.Model.TaskSettings) As String
             Return settings.TaskType
+        End Function
+
+        ''' <summary>The task's name, as the content type page asks for it.</summary>
+        <System.Runtime.CompilerServices.Extension()>
+        Friend Function GetDisplayName(ByVal settings As Pelvera.XPlica.Exporting.Model.TaskSettings) As String
+            Return settings.TaskName
         End Function
 
     End Module

@@ -2,6 +2,7 @@ Imports Pelvera.XPlica
 Imports Pelvera.XPlica.Exporting
 Imports Pelvera.XPlica.Exporting.Model
 Imports Pelvera.Windows.Application
+Imports ContentTypeOptions = Pelvera.XPlica.ContentTypeOptions
 
 Namespace ExportWizard
 ''' <summary>
@@ -15,7 +16,7 @@ Friend Class ContentTypeWizardPage
 #Region "Fields"
 
     Private contentSettings As ContentAndMetadataSettings
-    Private lookupData As [Lookup]
+    Private lookupData As LookupDataFile
     Private exportSettings As TaskSettings
 
 #End Region

@@ -75,7 +75,13 @@ namespace Pelvera.XPlica
         ApplyNone = DoNotImport,
         ApplyStaticValues = FromSharePoint,
         ApplySourceValue = FromSource,
-        ApplyDefaultContentTypeOfList = SharePointColumn
+        ApplyDefaultContentTypeOfList = SharePointColumn,
+        // The names that 039's publish wizard content type page uses (its option list read as index + 1 like the task
+        // wizard's page: Specify, None, MetadataBased = 1, 2, 3; All = its default radio).
+        All = FromSource,
+        Specify = FromSharePoint,
+        None = DoNotImport,
+        MetadataBased = MapToExisting
     }
 
     /// <summary>
