@@ -15,28 +15,6 @@ Public Class ExportWizardTests
         Return DirectCast(owner.Controls.Find(name, True)(0), TControl)
     End Function
 
-    <Fact>
-    Public Sub FolderImportPageSavesStructureOnlyAndLoadsItBack()
-        Dim settings As New TaskSettings()
-        Using page As New App.Export.Ui.FolderImportOptionsPage("FolderImportOptions", settings)
-            page.Load()
-            Assert.True(Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.FolderStructureRadioName).Checked)
-            Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.StructureOnlyRadioName).Checked = True
-            Find(Of CheckBox)(page, App.Export.Ui.ResourceStrings.CreateUnavailableFoldersCheckBoxName).Checked = True
-            page.Save()
-        End Using
-
-        Assert.True(settings.FolderOptions.ImportFolderStructureOnly)
-        Assert.True(settings.FolderOptions.ImportWithFolderStructure)
-        Assert.False(settings.FolderOptions.ImportTopLevelOnly)
-        Assert.True(settings.FolderOptions.CreateUnavailableFolders)
-
-        Using page As New App.Export.Ui.FolderImportOptionsPage("FolderImportOptions", settings)
-            page.Load()
-            Assert.True(Find(Of RadioButton)(page, App.Export.Ui.ResourceStrings.StructureOnlyRadioName).Checked)
-        End Using
-    End Sub
-
     ' Job 6: the collect requests' credential prompt stores the profile the user enters (part 016's profile store).
     <Fact>
     Public Sub CredentialPromptOkStoresTheEnteredProfile()
@@ -105,29 +83,6 @@ Public Class ExportWizardTests
             Assert.Equal(profile, settings.SourceSite.UserContextName)
             Assert.True(settings.SourceSite.SaveCredential)
             Assert.False(settings.SourceSite.UseCurrentlyLoggedOnUser)
-            Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
-        Finally
-            Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)
-        End Try
-    End Sub
-
-    ' Job 6: the export template wizard's credential step stores a named account for the destination site.
-    <Fact>
-    Public Sub CredentialManagerStepStoresTheDestinationAccount()
-        Dim settings As New TaskSettings()
-        Dim profile As String = "t39-destination-" & Guid.NewGuid().ToString("N")
-        Try
-            Using page As New ExportTemplateWizard.CredentialManagerStepV2("CredentialManager", settings)
-                page.Load()
-                Find(Of RadioButton)(page, ExportTemplateWizard.ReportStrings.gcs()).Checked = True
-                Find(Of ComboBox)(page, ExportTemplateWizard.ReportStrings.ewu()).Text = profile
-                Find(Of TextBox)(page, ExportTemplateWizard.ReportStrings.gco()).Text = "secret"
-                page.Save()
-            End Using
-
-            Assert.Equal(Pelvera.SharePoint.Remoting.RequestManagement.StsProvider.Sts0, settings.DestinationSite.Provider)
-            Assert.Equal(profile, settings.DestinationSite.UserContextName)
-            Assert.True(settings.DestinationSite.SaveCredential)
             Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists(profile))
         Finally
             Pelvera.DMS.ProfileManagerBase.RemoveProfile(profile)

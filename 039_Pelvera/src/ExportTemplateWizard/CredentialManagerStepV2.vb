@@ -205,10 +205,10 @@ Namespace ExportTemplateWizard
                     taskSettings.SourceSite.SaveCredential = False
                     ' This copies the page's flag field, which is False unless set elsewhere in
                     ' the class.
-                    taskSettings.SourceSite.HasSharedCredentials = sourceStoredFlag
+                    taskSettings.SourceSite.StoredFlag = sourceStoredFlag
                 ElseIf SourceUseUserContextOption.Checked Then
                     taskSettings.SourceSite.Provider = StsProvider.Sts0
-                    taskSettings.SourceSite.HasSharedCredentials = False
+                    taskSettings.SourceSite.StoredFlag = False
                     ' Current-account sign-in is only inferred when the name equals the domain and
                     ' user name joined by dja(), ignoring case, and the password box still holds
                     ' the dnr() marker. Typing any password turns even the current user's name
@@ -253,10 +253,10 @@ Namespace ExportTemplateWizard
                     taskSettings.DestinationSite.UseCurrentlyLoggedOnUser = False
                     taskSettings.DestinationSite.UserContextName = System.Environment.UserDomainName & ReportStrings.dja() & System.Environment.UserName
                     taskSettings.DestinationSite.SaveCredential = False
-                    taskSettings.DestinationSite.HasSharedCredentials = destinationStoredFlag
+                    taskSettings.DestinationSite.StoredFlag = destinationStoredFlag
                 ElseIf DestinationUseUserContextOption.Checked Then
                     taskSettings.DestinationSite.Provider = StsProvider.Sts0
-                    taskSettings.DestinationSite.HasSharedCredentials = False
+                    taskSettings.DestinationSite.StoredFlag = False
                     ' Same rule as for the source: a matching name with the marker means current
                     ' account, and anything else is saved as a named account.
                     If String.Equals(DestinationUserComboBox.Text, System.Environment.UserDomainName & ReportStrings.dja() & System.Environment.UserName, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Compare(ReportStrings.dnr(), DestinationPasswordBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0 Then

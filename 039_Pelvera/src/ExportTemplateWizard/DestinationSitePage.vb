@@ -274,11 +274,11 @@ Public Class DestinationSitePage
             taskSettings.DestinationSite.SaveCredential = False
             ' JTTHxZ receives the impersonation result only for current identity. The other branch
             ' always writes False.
-            taskSettings.DestinationSite.HasSharedCredentials = Me.impersonationActive
+            taskSettings.DestinationSite.JTTHxZ = Me.impersonationActive
 
         Else
             taskSettings.DestinationSite.Provider = StsProvider.Other
-            taskSettings.DestinationSite.HasSharedCredentials = False
+            taskSettings.DestinationSite.JTTHxZ = False
             If Me.UseUserContextOption.Checked Then
                 If String.Equals(UserNameComboBox.Text, Environment.UserDomainName & "\" & Environment.UserName, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Compare("*#*H/o8%*%)*#*", PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0 Then
                     taskSettings.DestinationSite.UseCurrentlyLoggedOnUser = True

@@ -243,10 +243,10 @@ Public Class SourceSitePage
             m_objConnectionSettings.SourceSite.UseCurrentlyLoggedOnUser = False
             m_objConnectionSettings.SourceSite.UserContextName = Environment.UserDomainName & "\" & Environment.UserName
             m_objConnectionSettings.SourceSite.SaveCredential = False
-            m_objConnectionSettings.SourceSite.HasSharedCredentials = m_blnIsAuthenticated
+            m_objConnectionSettings.SourceSite.IsClaimsAuthenticated = m_blnIsAuthenticated
         Else
             m_objConnectionSettings.SourceSite.Provider = StsProvider.OnPremise
-            m_objConnectionSettings.SourceSite.HasSharedCredentials = False
+            m_objConnectionSettings.SourceSite.IsClaimsAuthenticated = False
             If UseUserContextOption.Checked Then
                 If String.Equals(UserNameCombo.Text, System.Environment.UserDomainName & "\" & System.Environment.UserName, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Compare("DefaultPassword", PasswordTextBox.Text, StringComparison.InvariantCultureIgnoreCase) = 0 Then
                     m_objConnectionSettings.SourceSite.UseCurrentlyLoggedOnUser = True

@@ -291,10 +291,10 @@ Partial Public Class DestinationSitePage
             Me.m_taskSettings.DestinationSite.UseCurrentlyLoggedOnUser = False
             Me.m_taskSettings.DestinationSite.UserContextName = Environment.UserDomainName & "\" & Environment.UserName
             Me.m_taskSettings.DestinationSite.SaveCredential = False
-            Me.m_taskSettings.DestinationSite.HasSharedCredentials = isDeviceEnabledSite
+            Me.m_taskSettings.DestinationSite.IsDeviceEnabledSite = isDeviceEnabledSite
         Else
             Me.m_taskSettings.DestinationSite.Provider = StsProvider.Default
-            Me.m_taskSettings.DestinationSite.HasSharedCredentials = False
+            Me.m_taskSettings.DestinationSite.IsDeviceEnabledSite = False
             Select Case AuthenticationModeComboBox.SelectedIndex
                 Case 0
                     Me.m_taskSettings.DestinationSite.AuthenticationMode = SPAuthenticationMode.Classic

@@ -294,10 +294,10 @@ Namespace ExportWizard
                 m_TaskSettings.SourceSite.UseCurrentlyLoggedOnUser = False
                 m_TaskSettings.SourceSite.UserContextName = System.Environment.UserDomainName & Strings2.GetDomainSeparator() & System.Environment.UserName
                 m_TaskSettings.SourceSite.SaveCredential = False
-                m_TaskSettings.SourceSite.HasSharedCredentials = keyChecked
+                m_TaskSettings.SourceSite.UseModernAuthentication = keyChecked
             Else
                 m_TaskSettings.SourceSite.Provider = StsProvider.NtlmOrKerberos
-                m_TaskSettings.SourceSite.HasSharedCredentials = False
+                m_TaskSettings.SourceSite.UseModernAuthentication = False
                 Select Case AuthenticationModeBox.SelectedIndex
                     Case 0
                         m_TaskSettings.SourceSite.AuthenticationMode = SPAuthenticationMode.Ntlm

@@ -139,7 +139,7 @@ namespace Pelvera.XPlica.Exporting.Model
 	}
 	
 	[XmlType("SiteDetails", Namespace="http://schemas.pelvera.com/xplica2010/sitedetails/")]
-	public class SiteDetails
+	public partial class SiteDetails
 	{
 		[ XmlAttribute() ]
 		public string URL = "" ;
