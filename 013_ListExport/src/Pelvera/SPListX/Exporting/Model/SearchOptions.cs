@@ -28,8 +28,9 @@ namespace Pelvera.SPListX.Exporting.Model
 
             // The engine ListExporter's search by a site query (its batch settings decide the file names).
             SPSiteSyntax,
-            // 015's search export page: the SharePoint objects added to the task's items by their addresses.
-            Url,
+            // 015's search export page: the SharePoint objects added to the task's items (its content table) by their
+            // addresses, which the engine exports as the task's own items.
+            Url = BrowseMode,
             // 015's older batch page names the batch file (0) and the live items (1) so.
             Batch = BatchFile,
             Live = BrowseMode,
