@@ -556,37 +556,11 @@ End Namespace
 
 Namespace WizardFramework
 
-    ''' <summary>The key and argument of the work the export-items page's status dialog runs.</summary>
-    Public Class ProgressEventArgs
-        Inherits EventArgs
-
-        Private ReadOnly _status As String
-        Private ReadOnly _data As Object
-
-        Public Sub New(ByVal status As String, ByVal data As Object)
-            _status = status
-            _data = data
-        End Sub
-
-        Public ReadOnly Property Status As String
-            Get
-                Return _status
-            End Get
-        End Property
-
-        Public ReadOnly Property Data As Object
-            Get
-                Return _data
-            End Get
-        End Property
-
-    End Class
-
     ''' <summary>017's status dialog controller under the export-items page's names: the keyed work is raised as StatusChanged.</summary>
     Public Class StatusUpdater
         Inherits usynL.StatusDialogController
 
-        Public Event StatusChanged(ByVal sender As Object, ByVal e As ProgressEventArgs)
+        Public Event StatusChanged(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
             MyBase.New(supportsCancel)
@@ -612,7 +586,7 @@ Namespace WizardFramework
         End Sub
 
         Private Sub OnStatusProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
-            RaiseEvent StatusChanged(sender, New ProgressEventArgs(e.Key, e.Argument))
+            RaiseEvent StatusChanged(sender, New usynL.ProgressEventArgs(e.Key, e.Argument))
         End Sub
 
     End Class

@@ -56,7 +56,7 @@ Namespace usynL
 
         ''' <summary>Shows or hides the progress bar (shown while a counted loop reports its percentage).</summary>
         Public Sub __nf0af8cc65dc0498c2851cd99(ByVal show As Boolean)
-            ShowProgressBar = show
+            MyBase.ShowProgressBar = show
         End Sub
 
         ''' <summary>Shows the progress window and runs the named process.</summary>

@@ -424,7 +424,7 @@ Namespace App.Export.Forms
         ''' <summary>
         ''' A callback method for UI to refresh progress status.
         '''  </summary>
-        Private Sub ProcessStatusUpdater_StatusChanged(ByVal s As Object, ByVal e As WizardFramework.ProgressEventArgs) _
+        Private Sub ProcessStatusUpdater_StatusChanged(ByVal s As Object, ByVal e As usynL.ProgressEventArgs) _
         Handles processStatusUpdater.StatusChanged
             Try
                 Dim rootPath As String
