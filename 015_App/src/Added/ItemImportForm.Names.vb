@@ -178,7 +178,7 @@ Friend Module ItemImportFormNames
     End Function
 
     ''' <summary>The export-items page's connector (032 HttpRequestManager) opens the web with the page's status updater.</summary>
-    <Extension()> Public Function OpenWeb(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal updater As WizardFramework.StatusUpdater) As SPWeb
+    <Extension()> Public Function OpenWeb(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal updater As usynL.StatusUpdater) As SPWeb
         Return manager.Connect(url, fileUrl)
     End Function
 
@@ -554,17 +554,15 @@ Namespace ConfigHelpers
 
 End Namespace
 
-Namespace WizardFramework
+Namespace usynL
 
-    ''' <summary>017's status dialog controller under the export-items page's names: the keyed work is raised as StatusChanged.</summary>
-    Public Class StatusUpdater
-        Inherits usynL.StatusDialogController
+    ''' <summary>
+    ''' The status updater under the export-items page's names: the keyed work is raised as StatusChanged, with 027's
+    ''' ProgressEventArgs (the page reads its key and argument), in place of the reporter's own StatusChanged.
+    ''' </summary>
+    Partial Public Class StatusUpdater
 
-        Public Event StatusChanged(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs)
-
-        Public Sub New(ByVal supportsCancel As Boolean)
-            MyBase.New(supportsCancel)
-        End Sub
+        Public Shadows Event StatusChanged(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
         ''' <summary>Whether the page's work is running (set by the page around each piece of work).</summary>
         Public Property IsRunning As Boolean
@@ -585,8 +583,8 @@ Namespace WizardFramework
             Run(owner, key, argument)
         End Sub
 
-        Private Sub OnStatusProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
-            RaiseEvent StatusChanged(sender, New usynL.ProgressEventArgs(e.Key, e.Argument))
+        Private Sub OnStatusChangedProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+            RaiseEvent StatusChanged(sender, New ProgressEventArgs(e.Key, e.Argument))
         End Sub
 
     End Class

@@ -419,7 +419,7 @@ Namespace App.Export.Forms
 
         End Function
 
-        Private WithEvents processStatusUpdater As New WizardFramework.StatusUpdater(True)
+        Private WithEvents processStatusUpdater As New usynL.StatusUpdater(True)
 
         ''' <summary>
         ''' A callback method for UI to refresh progress status.
@@ -463,7 +463,7 @@ Namespace App.Export.Forms
         Private Sub RefreshStatus(ByVal node As TreeNode, ByVal [event] As String)
             ' Assigning the WithEvents field moves the Handles subscription to the new instance,
             ' so the report below reaches ProcessStatusUpdater_StatusChanged.
-            processStatusUpdater = New WizardFramework.StatusUpdater(True)
+            processStatusUpdater = New usynL.StatusUpdater(True)
             Me.Refresh()
 
             processStatusUpdater.ReportStatus(Me, [event], node)
