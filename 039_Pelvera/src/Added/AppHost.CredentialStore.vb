@@ -6,9 +6,10 @@ Imports Pelvera.DMS
 
 Namespace AppHost
 
-    Public NotInheritable Class CredentialStore
+    Public Class CredentialStore
 
-        Private Sub New()
+        ''' <summary>Shared members only; ControlHost.CredentialStore and Contracts.CredentialStore name this store.</summary>
+        Protected Sub New()
         End Sub
 
         ''' <summary>The network credential of the stored profile (the default credentials when there is none).</summary>
@@ -47,6 +48,40 @@ Namespace AppHost
 
         Public Shared Function GetCustomCredentialProfileNames(ByVal sortAsListed As Boolean) As String()
             Return GetProfileNames(sortAsListed)
+        End Function
+
+        ' The same store under the names the export wizard pages (App\Export\Ui: ControlHost.CredentialStore) and the
+        ' export template wizard's pages (Contracts.CredentialStore) call.
+        Public Shared Function Exists(ByVal profileName As String) As Boolean
+            Return ProfileManagerBase.IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function IsStored(ByVal profileName As String) As Boolean
+            Return ProfileManagerBase.IsProfileExists(profileName)
+        End Function
+
+        Public Shared Function GetCredential(ByVal profileName As String) As ICredentials
+            Return ProfileManagerBase.GetNetworkCredential(profileName)
+        End Function
+
+        Public Shared Function GetCredentials(ByVal profileName As String) As ICredentials
+            Return ProfileManagerBase.GetNetworkCredential(profileName)
+        End Function
+
+        Public Shared Function GetUserNames() As String()
+            Return ProfileManagerBase.GetProfiles()
+        End Function
+
+        Public Shared Function GetNames() As String()
+            Return ProfileManagerBase.GetProfiles()
+        End Function
+
+        Public Shared Function GetNames(ByVal sortAsListed As Boolean) As String()
+            Return ProfileManagerBase.GetProfiles(sortAsListed)
+        End Function
+
+        Public Shared Function GetAliases() As String()
+            Return ProfileManagerBase.GetProfiles()
         End Function
 
     End Class

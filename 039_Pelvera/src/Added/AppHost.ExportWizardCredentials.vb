@@ -7,7 +7,7 @@ Imports Pelvera.DMS
 
 Namespace AppHost
 
-    Partial Public NotInheritable Class CredentialStore
+    Partial Public Class CredentialStore
 
         Public Shared Function __n64860a891997523dc3945f89(ByVal profileName As String) As Boolean
             Return ProfileManagerBase.IsProfileExists(profileName)

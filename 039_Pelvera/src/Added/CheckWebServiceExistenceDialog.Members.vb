@@ -100,7 +100,7 @@ Namespace AppHost
 
     End Class
 
-    Partial Public NotInheritable Class CredentialStore
+    Partial Public Class CredentialStore
 
         Public Shared Function IsProfileIdExists(ByVal profileName As String) As Boolean
             Return CredentialExists(profileName)

@@ -8,57 +8,8 @@ Imports Pelvera.DMS
 
 Namespace ControlHost
 
-    Public NotInheritable Class CredentialStore
-
-        Private Sub New()
-        End Sub
-
-        Public Shared Function CredentialExists(ByVal profileName As String) As Boolean
-            Return ProfileManagerBase.IsProfileExists(profileName)
-        End Function
-
-        Public Shared Function Contains(ByVal profileName As String) As Boolean
-            Return ProfileManagerBase.IsProfileExists(profileName)
-        End Function
-
-        Public Shared Function Exists(ByVal profileName As String) As Boolean
-            Return ProfileManagerBase.IsProfileExists(profileName)
-        End Function
-
-        Public Shared Function AddCredential(ByVal profileName As String, ByVal password As String) As Boolean
-            Return ProfileManagerBase.AddProfile(profileName, password)
-        End Function
-
-        Public Shared Function Add(ByVal profileName As String, ByVal password As String) As Boolean
-            Return ProfileManagerBase.AddProfile(profileName, password)
-        End Function
-
-        ''' <summary>Replaces the stored password of the profile.</summary>
-        Public Shared Function UpdateCredential(ByVal profileName As String, ByVal password As String) As Boolean
-            Return AppHost.CredentialStore.UpdateCredentialInternal(profileName, password)
-        End Function
-
-        Public Shared Function Update(ByVal profileName As String, ByVal password As String) As Boolean
-            Return AppHost.CredentialStore.UpdateCredentialInternal(profileName, password)
-        End Function
-
-        Public Shared Function GetCredential(ByVal profileName As String) As ICredentials
-            Return ProfileManagerBase.GetNetworkCredential(profileName)
-        End Function
-
-        Public Shared Function GetUserNames() As String()
-            Return ProfileManagerBase.GetProfiles()
-        End Function
-
-        Public Shared Function GetNames() As String()
-            Return ProfileManagerBase.GetProfiles()
-        End Function
-
-        Public Shared Function GetAliases() As String()
-            Return ProfileManagerBase.GetProfiles()
-        End Function
-
-    End Class
+    ''' <summary>The one stored-profile store, AppHost.CredentialStore, under the name these pages call.</summary>
+    Public NotInheritable Class CredentialStore : Inherits AppHost.CredentialStore : End Class
 
     Public NotInheritable Class CredentialParser
 

@@ -7,7 +7,7 @@
 ' - RequestContextFactory: the request parity the connection is opened with (RequestParityProvider);
 ' - ServiceChecks.XPlicaServicesChecker / ServiceDiscovery.XPlicaServiceLocator: whether the site has the companion
 '   services, as part 018's SPFeatureVerifier checks it;
-' - Contracts.CredentialStore / CredentialHelper: the stored profiles
+' - Contracts.CredentialStore (AppHost.CredentialStore under this name) / CredentialHelper: the stored profiles
 '   (part 016's ProfileManagerBase), the user/domain split, the service instance (pipe) name and the program folder;
 ' - Logging.LogService.GetInstance: the active error log writer (LogService.Instance).
 Imports System.Net
@@ -88,44 +88,8 @@ End Namespace
 
 Namespace Contracts
 
-    Partial Public NotInheritable Class CredentialStore
-
-        Private Sub New()
-        End Sub
-
-        Public Shared Function Exists(ByVal profileName As String) As Boolean
-            Return ProfileManagerBase.IsProfileExists(profileName)
-        End Function
-
-        Public Shared Function Add(ByVal profileName As String, ByVal password As String) As Boolean
-            Return ProfileManagerBase.AddProfile(profileName, password)
-        End Function
-
-        Public Shared Function Update(ByVal profileName As String, ByVal password As String) As Boolean
-            Return AppHost.CredentialStore.UpdateCredentialInternal(profileName, password)
-        End Function
-
-        Public Shared Function GetCredentials(ByVal profileName As String) As ICredentials
-            Return ProfileManagerBase.GetNetworkCredential(profileName)
-        End Function
-
-        Public Shared Function GetNames(ByVal sortAsListed As Boolean) As String()
-            Return ProfileManagerBase.GetProfiles(sortAsListed)
-        End Function
-
-        Public Shared Function Contains(ByVal profileName As String) As Boolean
-            Return ProfileManagerBase.IsProfileExists(profileName)
-        End Function
-
-        Public Shared Function GetCredential(ByVal profileName As String) As ICredentials
-            Return ProfileManagerBase.GetNetworkCredential(profileName)
-        End Function
-
-        Public Shared Function GetUserNames(ByVal sortAsListed As Boolean) As String()
-            Return ProfileManagerBase.GetProfiles(sortAsListed)
-        End Function
-
-    End Class
+    ''' <summary>The one stored-profile store, AppHost.CredentialStore, under the name these pages call.</summary>
+    Public NotInheritable Class CredentialStore : Inherits AppHost.CredentialStore : End Class
 
     Partial Public NotInheritable Class CredentialHelper
 
@@ -190,14 +154,6 @@ Namespace Contracts
 
         Public Shared Function GetConfigFolderPath() As String
             Return AppDomain.CurrentDomain.BaseDirectory
-        End Function
-
-    End Class
-
-    Partial Public NotInheritable Class CredentialStore
-
-        Public Shared Function IsStored(ByVal profileName As String) As Boolean
-            Return ProfileManagerBase.IsProfileExists(profileName)
         End Function
 
     End Class

@@ -20,7 +20,7 @@ Namespace AppHost
 
     End Class
 
-    Partial Public NotInheritable Class CredentialStore
+    Partial Public Class CredentialStore
 
         Public Shared Function Contains(ByVal profileName As String) As Boolean
             Return CredentialExists(profileName)

@@ -28,7 +28,7 @@ Namespace AppHost
 
     End Class
 
-    Partial Public NotInheritable Class CredentialStore
+    Partial Public Class CredentialStore
 
         Public Shared Function IsCredentialExist(ByVal profileName As String) As Boolean
             Return CredentialExists(profileName)

@@ -54,7 +54,7 @@ End Namespace
 
 Namespace AppHost
 
-    Partial Public NotInheritable Class CredentialStore
+    Partial Public Class CredentialStore
 
         Public Shared Function GetCredentialProfiles(ByVal sortAsListed As Boolean) As String()
             Return GetProfileNames(sortAsListed)
