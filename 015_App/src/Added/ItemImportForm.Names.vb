@@ -178,7 +178,7 @@ Friend Module ItemImportFormNames
     End Function
 
     ''' <summary>The export-items page's connector (032 HttpRequestManager) opens the web with the page's status updater.</summary>
-    <Extension()> Public Function OpenWeb(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal updater As WizardFramework.StatusUpdater) As SPWeb
+    <Extension()> Public Function OpenWeb(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal updater As usynL.StatusUpdater) As SPWeb
         Return manager.Connect(url, fileUrl)
     End Function
 
@@ -554,43 +554,15 @@ Namespace ConfigHelpers
 
 End Namespace
 
-Namespace WizardFramework
+Namespace usynL
 
-    ''' <summary>The key and argument of the work the export-items page's status dialog runs.</summary>
-    Public Class ProgressEventArgs
-        Inherits EventArgs
+    ''' <summary>
+    ''' The status updater under the export-items page's names: the keyed work is raised as StatusChanged, with 027's
+    ''' ProgressEventArgs (the page reads its key and argument), in place of the reporter's own StatusChanged.
+    ''' </summary>
+    Partial Public Class StatusUpdater
 
-        Private ReadOnly _status As String
-        Private ReadOnly _data As Object
-
-        Public Sub New(ByVal status As String, ByVal data As Object)
-            _status = status
-            _data = data
-        End Sub
-
-        Public ReadOnly Property Status As String
-            Get
-                Return _status
-            End Get
-        End Property
-
-        Public ReadOnly Property Data As Object
-            Get
-                Return _data
-            End Get
-        End Property
-
-    End Class
-
-    ''' <summary>017's status dialog controller under the export-items page's names: the keyed work is raised as StatusChanged.</summary>
-    Public Class StatusUpdater
-        Inherits usynL.StatusDialogController
-
-        Public Event StatusChanged(ByVal sender As Object, ByVal e As ProgressEventArgs)
-
-        Public Sub New(ByVal supportsCancel As Boolean)
-            MyBase.New(supportsCancel)
-        End Sub
+        Public Shadows Event StatusChanged(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
         ''' <summary>Whether the page's work is running (set by the page around each piece of work).</summary>
         Public Property IsRunning As Boolean
@@ -611,7 +583,7 @@ Namespace WizardFramework
             Run(owner, key, argument)
         End Sub
 
-        Private Sub OnStatusProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
+        Private Sub OnStatusChangedProcessing(ByVal sender As Object, ByVal e As ProcessingEventArgs) Handles Me.Processing
             RaiseEvent StatusChanged(sender, New ProgressEventArgs(e.Key, e.Argument))
         End Sub
 
