@@ -1,5 +1,9 @@
-' Missing tree grid of the two main windows, written from their callers: a DataGridView whose
-' rows hold child rows that are shown under them when they are expanded.
+' Missing tree grid of the two main windows (008) and the validator dialogs (022, 027), written from their callers:
+' a DataGridView whose rows hold child rows that are shown under them when they are expanded. Moved here from 008's
+' program project so that every caller sees it, in the namespace the dialogs name.
+
+Namespace Pelvera.DMS.Controls
+
 
 ''' <summary>A row of the tree grid with its child rows.</summary>
 Public Class TreeGridRow
@@ -140,78 +144,25 @@ Public Class TreeGridView
         _imageList = images
     End Sub
 
+    Public Property ImageList As ImageList
+        Get
+            Return _imageList
+        End Get
+        Set(ByVal value As ImageList)
+            _imageList = value
+        End Set
+    End Property
+
     Public Sub SetImageIndicationEnabled(ByVal enabled As Boolean)
         _imageIndication = enabled
     End Sub
 End Class
 
-' Launcher window names.
-
-''' <summary>Grid of the launcher: categories with their tasks.</summary>
-Public Class IActivityGrid
-    Inherits TreeGridView
-
-    Public ReadOnly Property ColorRows As TreeRowCollection
-        Get
-            Return ChildRows()
-        End Get
-    End Property
-End Class
-
-''' <summary>A category (colour band) or task row of the launcher grid.</summary>
-Public Class ColorRow
-    Inherits TreeGridRow
-
-    Private _image As Image
-
-    Public Function GetCells() As DataGridViewCellCollection
-        Return Cells
-    End Function
-
-    Public Sub SetImage(ByVal image As Image)
-        _image = image
-    End Sub
-
-    Public Function GetImage() As Image
-        Return _image
-    End Function
-End Class
-
-''' <summary>Text column that can show an image beside its text.</summary>
-Public Class IColumnBinder
+''' <summary>The grid's tree column: a text column holding the node image its designer sets.</summary>
+Public Class TreeGridColumn
     Inherits DataGridViewTextBoxColumn
 
-    Private _image As Image
-
-    Public Sub SetImage(ByVal image As Image)
-        _image = image
-    End Sub
+    Public Property DefaultNodeImage As Image
 End Class
 
-''' <summary>A row of links (modules, start pages) in the launcher's side panel.</summary>
-Public Class ProgressGauge
-    Inherits FlowLayoutPanel
-
-    Private _maximumWidth As Double
-    Private _linkFont As Font
-    Private _linkColor As Color = Color.RoyalBlue
-
-    Public Sub SetAutoAdjustVisibility(ByVal value As Boolean)
-        AutoSize = value
-    End Sub
-    Public Sub SetMaximumWidth(ByVal value As Double)
-        _maximumWidth = value
-    End Sub
-    Public Sub SetLinkFont(ByVal value As Font)
-        _linkFont = value
-    End Sub
-    Public Sub SetPrimaryLinksSpacing(ByVal value As Double)
-        Padding = New Padding(CInt(value))
-    End Sub
-    Public Sub SetLinksSpacing(ByVal value As Double)
-        Margin = New Padding(CInt(value))
-    End Sub
-    Public Sub SetNormalLinkColor(ByVal value As Color)
-        _linkColor = value
-    End Sub
-End Class
+End Namespace
