@@ -1,6 +1,7 @@
 ' Folders of the list updater (CredentialHelpers.AppPaths), missing from the first commit and written from
 ' its callers: the licence check hands the install folder to the licensing component, the lookup views
-' write their sample files to the sample folder and return to the startup folder after a file dialog.
+' write their sample files to the sample folder and return to the startup folder after a file dialog; the to-do
+' schedule page checks the task name and sets "run now".
 Imports System.IO
 
 Namespace CredentialHelpers
@@ -40,6 +41,21 @@ Namespace CredentialHelpers
         Public Shared Function SplitCredential(ByVal account As String, ByRef userName As String, ByRef domainName As String) As Boolean
             Return GetEncodedUserName(account, userName, domainName)
         End Function
+
+        ''' <summary>Whether a task name holds no character that a folder name can't hold (the task is saved in a folder of its name).</summary>
+        Public Shared Function IsValidTaskName(ByVal taskName As String) As Boolean
+            Return Pelvera.DMS.TaskManager.IsValidFileName(taskName)
+        End Function
+
+        ''' <summary>Whether a task is already saved under the name (the to-do schedule page's duplicate check).</summary>
+        Public Function IsAutoExportExists(ByVal taskName As String) As Boolean
+            Return Pelvera.DMS.TaskManager.IsTaskExists(taskName)
+        End Function
+
+        ''' <summary>Whether the task runs as soon as the wizard closes (as the other schedule pages set TaskManager.RunTaskNow).</summary>
+        Public Shared Sub ConfigureToDosTask(ByVal runNow As Boolean)
+            Pelvera.DMS.TaskManager.RunTaskNow = runNow
+        End Sub
 
     End Class
 

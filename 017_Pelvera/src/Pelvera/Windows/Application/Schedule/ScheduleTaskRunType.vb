@@ -44,6 +44,13 @@ Namespace Pelvera.Windows.Application.Schedule
         AtStartup = RunAtStartup
         AtLogon = RunAtLogon
         WhenIdle = RunOnIdle
+        ' The same run types under the names of the list updater's to-do schedule page (022 SiteWizard/ExportTaskPage).
+        Monthly_Type_1_DayMonth = RunMonthly
+        Monthly_Type_2_WeekPartMonth = RunMonthlyDayOfWeek
+        Once = RunOnce
+        Startup = RunAtStartup
+        LogOn = RunAtLogon
+        IdleComputer = RunOnIdle
     End Enum
 
 End Namespace
