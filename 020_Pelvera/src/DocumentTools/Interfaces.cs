@@ -171,7 +171,9 @@ namespace Pelvera.DocKIT.Controls
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
         // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
         Overwrite = 9,
-        Preserve = 10
+        Preserve = 10,
+        // The name of None in 022's other version of the update options page (AllListUpdatingWizard/UpdateOptionsView).
+        DoNotUpdate = None
     }
     /// <summary>
     /// Numbers are set by hand and do not follow declaration order; new members need unused
@@ -192,7 +194,9 @@ namespace Pelvera.DocKIT.Controls
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
         // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
         Overwrite = 10,
-        Preserve = 11
+        Preserve = 11,
+        // The name of None in 022's other version of the update options page (AllListUpdatingWizard/UpdateOptionsView).
+        DoNotUpdate = None
     }
     public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value,
         // The names 027's FunctionBuilder checks a formula by (one per-character token each, as FormulaLexer gives them).

@@ -1,0 +1,18 @@
+' The window helpers that the other version's pages call (CredentialHelpers.ControlInvoker), missing from the first
+' commit and written from their callers: Disable(handle) at the start of a page's Load is the redraw lock that the
+' page's twin (Wizards/UpdateViews/FileVersionStatusView) takes there, 020's GridView.LockWindowUpdate.
+Namespace CredentialHelpers
+
+    Public NotInheritable Class ControlInvoker
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>Stops the window redrawing (IntPtr.Zero lets it redraw again).</summary>
+        Public Shared Function Disable(ByVal handle As IntPtr) As Boolean
+            Return Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Function
+
+    End Class
+
+End Namespace
