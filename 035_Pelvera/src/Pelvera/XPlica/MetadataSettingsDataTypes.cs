@@ -75,7 +75,13 @@ namespace Pelvera.XPlica
         ApplyNone = DoNotImport,
         ApplyStaticValues = FromSharePoint,
         ApplySourceValue = FromSource,
-        ApplyDefaultContentTypeOfList = SharePointColumn
+        ApplyDefaultContentTypeOfList = SharePointColumn,
+        // The names that 039's publish wizard content type page uses (its option list read as index + 1 like the task
+        // wizard's page: Specify, None, MetadataBased = 1, 2, 3; All = its default radio).
+        All = FromSource,
+        Specify = FromSharePoint,
+        None = DoNotImport,
+        MetadataBased = MapToExisting
     }
 
     /// <summary>
@@ -136,7 +142,11 @@ namespace Pelvera.XPlica
         TakeFromSingleColumn = ExternalColumn,
         Source = SharePointColumn,
         DoNotMigrate = NotApplicable,
-        TakeFromList = 5
+        TakeFromList = 5,
+        // The names that 039's publish wizard date page uses: the date from a column of the metadata file, and the
+        // current date (a value of its own: no date of the source or the file is set).
+        CreatedDate = ExternalColumn,
+        CurrentDate = 6
     }
 
     /// <summary>
@@ -172,7 +182,11 @@ namespace Pelvera.XPlica
         TakeFromSingleColumn = ExternalColumn,
         Source = SharePointColumn,
         DoNotMigrate = NotApplicable,
-        TakeFromList = 5
+        TakeFromList = 5,
+        // The names that 039's publish wizard date page uses: the date from a column of the metadata file, and the
+        // current date (a value of its own: no date of the source or the file is set).
+        CreatedDate = ExternalColumn,
+        CurrentDate = 6
     }
 
     /// <summary>
