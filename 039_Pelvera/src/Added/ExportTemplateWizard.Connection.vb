@@ -2,7 +2,7 @@
 ' file holds, written from those pages:
 ' - ActivityLogReports.CopyNavigator: the navigator as the pages hand it the connected webs and the companion services
 '   flags and read the task's settings from it (the wizard that implements it is in no file);
-' - IActiveCheckService: the SSO companion's site activity service (ActivityLogExport.ISiteActivityService, over the
+' - IActiveCheckService: the SSO companion's site activity service (ActivityExport.ISiteActivityService, over the
 '   named pipe of ServiceEndpoints.ActiveCheckServiceUrl – the address DestinationSitePage spells out);
 ' - RequestContextFactory: the request parity the connection is opened with (RequestParityProvider);
 ' - ServiceChecks.XPlicaServicesChecker / ServiceDiscovery.XPlicaServiceLocator: whether the site has the companion
@@ -28,7 +28,7 @@ Namespace ActivityLogReports
 
     <ServiceContract()>
     Public Interface IActiveCheckService
-        Inherits ActivityLogExport.ISiteActivityService
+        Inherits ActivityExport.ISiteActivityService
     End Interface
 
     Public NotInheritable Class RequestContextFactory

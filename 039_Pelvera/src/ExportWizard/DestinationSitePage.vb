@@ -598,8 +598,8 @@ Partial Public Class DestinationSitePage
             Dim endPointUrl As String = ""
             Try
                 endPointUrl = String.Format("net.pipe://127.0.0.1/{0}", AppHost.AccountSettingsStore.GetServiceName())
-                Using factory As New ChannelFactory(Of ActivityLogExport.ISiteActivityService)(New NetNamedPipeBinding(NetNamedPipeSecurityMode.None), New EndpointAddress(endPointUrl))
-                    Dim activityService As ActivityLogExport.ISiteActivityService = factory.CreateChannel
+                Using factory As New ChannelFactory(Of ActivityExport.ISiteActivityService)(New NetNamedPipeBinding(NetNamedPipeSecurityMode.None), New EndpointAddress(endPointUrl))
+                    Dim activityService As ActivityExport.ISiteActivityService = factory.CreateChannel
                     If activityService.IsActive(dest.GetUrl()) = True Then
                         isDeviceEnabledSite = True
                         Logging.LogManager.GetLogger().WriteToLog(Strings2.PageName(), Strings2.ServiceCheckLogMessage(), dest.GetUrl(), Strings2.ServiceActiveLogText())

@@ -540,10 +540,10 @@ Namespace ExportWizard
             ' pipe, leaves keyChecked False.
             If Provider = StsProvider.WindowsIfPossible AndAlso Not XPlicaSourceWeb Is Nothing Then
                 Dim endpointAddress As String
-                Dim siteServices As ActivityLogExport.ISiteActivityService
+                Dim siteServices As ActivityExport.ISiteActivityService
                 Try
                     endpointAddress = String.Format(Strings2.GetServiceEndpointFormat(), AppHost.AccountSettingsStore.GetServiceHostName())
-                    Using factory As New ChannelFactory(Of ActivityLogExport.ISiteActivityService)(New NetNamedPipeBinding(NetNamedPipeSecurityMode.None), New EndpointAddress(endpointAddress))
+                    Using factory As New ChannelFactory(Of ActivityExport.ISiteActivityService)(New NetNamedPipeBinding(NetNamedPipeSecurityMode.None), New EndpointAddress(endpointAddress))
                         siteServices = factory.CreateChannel()
                         If siteServices.IsActive(XPlicaSourceWeb.URL) Then
                             keyChecked = True
