@@ -13,7 +13,7 @@ namespace Pelvera.DocKIT.Controls
     /// files from reading back.
     /// </summary>
     [Serializable, XmlType("ColumnManagerSettings", Namespace = "http://schemas.dockit.example/DocKIT2010/columnmanagersettings/")]
-    public class ColumnManagerSettings:ColumnManagerBase
+    public partial class ColumnManagerSettings:ColumnManagerBase
     {
         [XmlElement]
         public ColumnManager ColumnManager = new ColumnManager();
