@@ -21,6 +21,8 @@ Namespace Pelvera.Windows.Application.UI
         CurlyBraces = FlowerBraces
         ' 027's App/Credentials CheckOutOptionsPage names the square brackets so.
         SquaredOpenCloseMacroFieldParenthesis = SquareBrackets
+        ' and its DocumentStatusPanel the braces (its twin DocumentStatusPage's style) so.
+        Parenthesis = FlowerBraces
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
