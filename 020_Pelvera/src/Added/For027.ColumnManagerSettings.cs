@@ -1,4 +1,5 @@
-// The name 027's column manager dialog (Pelvera.Dockit.UIManagement.Dialogs.ColumnManagerDialog) gives LoadOrCreate.
+// The names 027's column manager dialogs give LoadOrCreate and Save: ColumnManagerDialog (CreateInstance) and
+// SharePointConnection.ColumnMappingForm, the other version of that dialog (ColumnManagerDetails, SaveSettings).
 namespace Pelvera.DocKIT.Controls
 {
     public partial class ColumnManagerSettings
@@ -6,6 +7,16 @@ namespace Pelvera.DocKIT.Controls
         public static ColumnManagerSettings CreateInstance()
         {
             return LoadOrCreate();
+        }
+
+        public static ColumnManagerSettings ColumnManagerDetails()
+        {
+            return LoadOrCreate();
+        }
+
+        public void SaveSettings()
+        {
+            Save();
         }
     }
 }

@@ -128,7 +128,7 @@ Partial Public Class LibraryBrowserForm
                     GetSPWebCollectionObjects()
                     LoadLibraryIntoView(selectedRootURL, CStr(ListName))
             End Select
-        Catch exp As RemoteObjects.VerificationException
+        Catch exp As System.Runtime.Remoting.RemotingException
             If exp.InnerException Is Nothing Then
                 errorMessage = exp.Message
             End If
@@ -148,20 +148,20 @@ Partial Public Class LibraryBrowserForm
         End Try
     End Sub
     Private Sub LoadWebSiteLibraryCollection()
-        Dim remoteSiteCollection As RemoteObjects.SharedItemCollection = Nothing
+        Dim remoteSiteCollection As SPListCollection = Nothing
         LibraryList.Items.Clear()
         LibraryList.BeginUpdate()
         Try
             If Not coreRemoteSite Is Nothing Then
                 Dim index As Integer = 0
                 If remoteObjectType = RequestManagement.RemoteObjectType.SPList Then
-                    LibraryList.Items.Add(CType(remoteObjectCollection, RemoteObjects.SharedItem).GetTitle(), 0)
-                    LibraryList.Items(index).Tag = CType(remoteObjectCollection, RemoteObjects.SharedItem).GetUrl()
+                    LibraryList.Items.Add(CType(remoteObjectCollection, SPList).GetTitle(), 0)
+                    LibraryList.Items(index).Tag = CType(remoteObjectCollection, SPList).GetUrl()
                     LibraryList.Items(0).Selected = True
                     index += 1
                 Else
                     remoteSiteCollection = coreRemoteSite.GetLists()
-                    For Each spCollection As RemoteObjects.SharedItem In remoteSiteCollection
+                    For Each spCollection As SPList In remoteSiteCollection
                         If Not spCollection.IsHidden() Then
                             LibraryList.Items.Add(spCollection.GetTitle(), 0)
                             LibraryList.Items(index).Tag = spCollection.GetUrl()
@@ -190,7 +190,7 @@ Partial Public Class LibraryBrowserForm
     Private Sub LoadLibraryIntoView(ByVal theSelectedLibraryRootURL As String, ByVal theSelectedLibraryName As String)
         Try
             If remoteObjectType = RequestManagement.RemoteObjectType.SPList Then
-                selectedLibrary = CType(remoteObjectCollection, RemoteObjects.SharedItem)
+                selectedLibrary = CType(remoteObjectCollection, SPList)
                 LoadSelectedLibraryColumns()
             End If
         Catch exp As Exception
@@ -202,7 +202,7 @@ Partial Public Class LibraryBrowserForm
         LibraryColumnsView.BeginUpdate()
         Dim itm1 As ListViewItem
         If Not selectedLibrary Is Nothing Then
-            For Each currentListColumn As RemoteObjects.ListColumn In selectedLibrary.GetFields()
+            For Each currentListColumn As SPField In selectedLibrary.GetFields()
                 If (currentListColumn.IsVisible() And Not currentListColumn.IsReadOnly()) And Not (String.Equals(currentListColumn.TypeAsString(), UiText.ContentTypeText, StringComparison.InvariantCultureIgnoreCase) AndAlso String.Equals(currentListColumn.InternalName(), UiText.CTIDText, StringComparison.InvariantCultureIgnoreCase)) Then
                     itm1 = LibraryColumnsView.Items.Add(currentListColumn.Title())
                     itm1.SubItems.Add(currentListColumn.TypeDisplayName())
