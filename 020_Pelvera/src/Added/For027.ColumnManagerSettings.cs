@@ -1,5 +1,6 @@
 // The names 027's column manager dialogs give LoadOrCreate and Save: ColumnManagerDialog (CreateInstance) and
-// SharePointConnection.ColumnMappingForm, the other version of that dialog (ColumnManagerDetails, SaveSettings).
+// SharePointConnection.ColumnMappingForm, the other version of that dialog (ColumnManagerDetails, SaveSettings);
+// ActivityExport.MappingForm (GetSharedInstance).
 namespace Pelvera.DocKIT.Controls
 {
     public partial class ColumnManagerSettings
@@ -10,6 +11,11 @@ namespace Pelvera.DocKIT.Controls
         }
 
         public static ColumnManagerSettings ColumnManagerDetails()
+        {
+            return LoadOrCreate();
+        }
+
+        public static ColumnManagerSettings GetSharedInstance()
         {
             return LoadOrCreate();
         }

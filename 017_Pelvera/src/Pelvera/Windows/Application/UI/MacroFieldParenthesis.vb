@@ -23,6 +23,8 @@ Namespace Pelvera.Windows.Application.UI
         SquaredOpenCloseMacroFieldParenthesis = SquareBrackets
         ' and its DocumentStatusPanel the braces (its twin DocumentStatusPage's style) so.
         Parenthesis = FlowerBraces
+        ' and its ActivityExport MappingForm the square brackets so.
+        Squares = SquareBrackets
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
