@@ -1,6 +1,6 @@
 // The names 027's column manager dialogs give LoadOrCreate and Save: ColumnManagerDialog (CreateInstance) and
 // SharePointConnection.ColumnMappingForm, the other version of that dialog (ColumnManagerDetails, SaveSettings);
-// ActivityExport.MappingForm (GetSharedInstance).
+// ActivityExport.MappingForm (GetSharedInstance) and ColumnMappingForm2 (CreateColumnManagerSettings).
 namespace Pelvera.DocKIT.Controls
 {
     public partial class ColumnManagerSettings
@@ -16,6 +16,11 @@ namespace Pelvera.DocKIT.Controls
         }
 
         public static ColumnManagerSettings GetSharedInstance()
+        {
+            return LoadOrCreate();
+        }
+
+        public static ColumnManagerSettings CreateColumnManagerSettings()
         {
             return LoadOrCreate();
         }
