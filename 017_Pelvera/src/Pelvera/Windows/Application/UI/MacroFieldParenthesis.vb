@@ -21,6 +21,10 @@ Namespace Pelvera.Windows.Application.UI
         CurlyBraces = FlowerBraces
         ' 027's App/Credentials CheckOutOptionsPage names the square brackets so.
         SquaredOpenCloseMacroFieldParenthesis = SquareBrackets
+        ' and its DocumentStatusPanel the braces (its twin DocumentStatusPage's style) so.
+        Parenthesis = FlowerBraces
+        ' and its ActivityExport MappingForm the square brackets so.
+        Squares = SquareBrackets
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
