@@ -16,4 +16,9 @@ Friend NotInheritable Class MessageText
     Public Const [FolderCreatorStep2] As String = NameOf([FolderCreatorStep2])
     Public Const [LoadPageError] As String = NameOf([LoadPageError])
     Public Const [TaskDetailsHeading] As String = NameOf([TaskDetailsHeading])
+    Public Const [ApplicationSubTaskPrefix] As String = NameOf([ApplicationSubTaskPrefix])
+    Public Const [ApplicationTaskType] As String = NameOf([ApplicationTaskType])
+    Public Const [ShowWizardLogDescription] As String = NameOf([ShowWizardLogDescription])
+    Public Const [ShowWizardLogText] As String = NameOf([ShowWizardLogText])
+    Public Const [TaskSubTaskPrefix] As String = NameOf([TaskSubTaskPrefix])
 End Class
