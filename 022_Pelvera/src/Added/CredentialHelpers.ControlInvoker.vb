@@ -13,6 +13,12 @@ Namespace CredentialHelpers
             Return Pelvera.DMS.GridView.LockWindowUpdate(handle)
         End Function
 
+        ''' <summary>The same redraw lock under the name that AllListUpdatingWizard/MetadataLookupView calls, where its twin
+        ''' (Wizards/UpdateViews/LookupFileView) takes GridView.LockWindowUpdate.</summary>
+        Public Shared Function SetOwnerHandle(ByVal handle As IntPtr) As Boolean
+            Return Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Function
+
     End Class
 
 End Namespace

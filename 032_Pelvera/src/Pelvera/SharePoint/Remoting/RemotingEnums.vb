@@ -46,6 +46,10 @@ Namespace Pelvera.SharePoint.Remoting
         None = DoNotAddNewValues
         AlwaysAppend = AlwaysAddNewValues
         AppendIfEnabled = UseSharePointDefault
+        ' The names that 022's other-version metadata page (AllListUpdatingWizard/MetadataLookupView) uses.
+        DoNotAppend = DoNotAddNewValues
+        AppendAlways = AlwaysAddNewValues
+        AppendIfFillInEnabled = UseSharePointDefault
     End Enum
 #End Region
 
