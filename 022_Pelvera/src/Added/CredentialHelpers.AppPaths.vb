@@ -32,6 +32,20 @@ Namespace CredentialHelpers
             End Get
         End Property
 
+        ''' <summary>SampleFolder under the name that AllListUpdatingWizard/MetadataImportView reads.</summary>
+        Public Shared ReadOnly Property SampleFilesPath As String
+            Get
+                Return SampleFolder
+            End Get
+        End Property
+
+        ''' <summary>The startup folder under the name that AllListUpdatingWizard/MetadataImportView restores after its file dialog.</summary>
+        Public Shared ReadOnly Property ExecutionPath As String
+            Get
+                Return CurrentDirectory()
+            End Get
+        End Property
+
         ''' <summary>Splits DOMAIN\user or user@domain into its user and domain names.</summary>
         Public Shared Function GetEncodedUserName(ByVal account As String, ByRef userName As String, ByRef domainName As String) As Boolean
             Return Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(account, userName, domainName)

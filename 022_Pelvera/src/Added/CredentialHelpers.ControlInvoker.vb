@@ -13,6 +13,11 @@ Namespace CredentialHelpers
             Return Pelvera.DMS.GridView.LockWindowUpdate(handle)
         End Function
 
+        ''' <summary>The same redraw lock under its own name (AllListUpdatingWizard/MetadataImportView).</summary>
+        Public Shared Function LockWindowUpdate(ByVal handle As IntPtr) As Boolean
+            Return Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Function
+
         ''' <summary>The same redraw lock under the name that AllListUpdatingWizard/MetadataLookupView calls, where its twin
         ''' (Wizards/UpdateViews/LookupFileView) takes GridView.LockWindowUpdate.</summary>
         Public Shared Function SetOwnerHandle(ByVal handle As IntPtr) As Boolean

@@ -1,21 +1,48 @@
+using System.Xml.Serialization;
+
 namespace Pelvera.DocKIT.AllList
 {
     /// <summary>
-    /// The task's source, as 022's other-version metadata page (AllListUpdatingWizard/MetadataLookupView.LoadFileName)
-    /// asks for it: declared in no file. The list updater's model keeps no source apart from the lookup file (which is
-    /// also its batch file, as the page's twin Wizards/UpdateViews/LookupFileView saves it), so a task has no source path
-    /// and no source type of its own, and the page shows the lookup's metadata file, as the twin does.
+    /// The names under which 022's other-version metadata pages read the task (declared in no file). Both pages ask, as
+    /// their twin Wizards/UpdateViews/MappingOptions.LoadBatchPanel does, whether an unnamed task of the batch task type
+    /// is being made (then the lookup's metadata file, else the batch file, is shown): the source path there is the task
+    /// name and the source type the task type. TaskTypeOption is the action type (MetadataImportView, where the twin reads
+    /// ActionType).
     /// </summary>
     public abstract partial class TaskBase
     {
+        /// <summary>AllListUpdatingWizard/MetadataLookupView: the task name.</summary>
         public string GetSourcePath()
         {
-            return string.Empty;
+            return TaskName;
         }
 
+        /// <summary>AllListUpdatingWizard/MetadataLookupView: the task type.</summary>
         public string GetSourceType()
         {
-            return string.Empty;
+            return TaskType;
+        }
+
+        /// <summary>AllListUpdatingWizard/MetadataImportView: the task name.</summary>
+        [XmlIgnore]
+        public string BatchFileName
+        {
+            get { return TaskName; }
+        }
+
+        /// <summary>AllListUpdatingWizard/MetadataImportView: the task type.</summary>
+        [XmlIgnore]
+        public string BatchTypeName
+        {
+            get { return TaskType; }
+        }
+
+        /// <summary>AllListUpdatingWizard/MetadataImportView: the action type.</summary>
+        [XmlIgnore]
+        public BaseActionType TaskTypeOption
+        {
+            get { return ActionType; }
+            set { ActionType = value; }
         }
     }
 }
