@@ -347,8 +347,9 @@ Friend Class ResourceStrings
     Public Shared Function [blq]() As String
         Return NameOf([blq])
     End Function
+    ' A file dialog's filter: its own name as the description, in the description|pattern form the dialog requires.
     Public Shared Function [blr]() As String
-        Return NameOf([blr])
+        Return NameOf([blr]) & "|*.*"
     End Function
     Public Shared Function [bls]() As String
         Return NameOf([bls])
@@ -3308,8 +3309,9 @@ Friend Class ResourceStrings
     Public Shared Function [MetadataLookupView_lblSheetName_Text]() As String
         Return NameOf([MetadataLookupView_lblSheetName_Text])
     End Function
+    ' A file dialog's filter: its own name as the description, in the description|pattern form the dialog requires.
     Public Shared Function [MetadataLookupView_LookupFileSelectorDialog_Filter]() As String
-        Return NameOf([MetadataLookupView_LookupFileSelectorDialog_Filter])
+        Return NameOf([MetadataLookupView_LookupFileSelectorDialog_Filter]) & "|*.*"
     End Function
     Public Shared Function [MetadataLookupView_LookupFileSelectorDialog_Title]() As String
         Return NameOf([MetadataLookupView_LookupFileSelectorDialog_Title])
