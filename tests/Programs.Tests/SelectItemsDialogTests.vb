@@ -1,29 +1,50 @@
+Imports System.Net
+Imports System.Net.Sockets
 Imports System.Reflection
+Imports Microsoft.SharePoint.Client.StandIn
+Imports Newtonsoft.Json.Linq
 Imports Pelvera.Dockit
 Imports Pelvera.Dockit.Importing.Model
 Imports Pelvera.Dockit.UIManagement.Dialogs
+Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.Windows.Application.Logging
 
 ''' <summary>
 ''' Job 5 of the importer: picking the items of a task in 027's SelectItemsDialog. The dialog is shown for a task and its
 ''' destination web (Shown builds the source roots and the destination tree), a folder typed into the source path box
 ''' becomes a favourite, the destination is typed, and Add puts the folder into the task's items under the library
-''' found for that destination; closing stops its enumeration.
+''' found for that destination; closing stops its enumeration. The web is 032's connection to a site on the SharePoint
+''' stand-in (127.0.0.1, a free port) whose library is created in the store.
 ''' </summary>
 Public Class SelectItemsDialogTests
     Implements IDisposable
 
     Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "select-items-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _siteUrl As String
+    Private ReadOnly _server As SharePointServer.StandInServer
 
     Public Sub New()
         Directory.CreateDirectory(_root)
+        Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Path.Combine(_root, "store"))
         Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(_root, "data"))
         Directory.CreateDirectory(Path.Combine(_root, "log"))
         ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = Path.Combine(_root, "log")
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        _siteUrl = "http://127.0.0.1:" & port & "/sites/importer"
+        _server = New SharePointServer.StandInServer(New SharePointServer.ServerOptions With {.Port = port, .Root = Path.Combine(_root, "store"), .Version = "14.0.0.7015"})
+        SiteStore.CreateList(SiteStore.EnsureWeb(_siteUrl, "Importer", "TEST\admin"), "Shared Documents", 101)
+        System.IO.File.WriteAllText(Path.Combine(SiteStore.HostFolder("127.0.0.1"), SharePointServer.Authenticator.AccountsFile), _
+            New JArray(New JObject(New JProperty("LoginName", "TEST\admin"), New JProperty("Password", "admin-pw"), New JProperty("Provider", "windows"))).ToString())
+        _server.Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        _server.Dispose()
         ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+        Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Nothing)
         Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
         Try
             Directory.Delete(_root, True)
@@ -43,19 +64,34 @@ Public Class SelectItemsDialogTests
         End While
     End Sub
 
+    ''' <summary>
+    ''' The destination web as the dialog's caller connects it, once 032's request-parity check has let the request manager
+    ''' through: its plain constructor, Windows credentials and its protocol managers, then Connect to the site.
+    ''' </summary>
+    Private Function ConnectWeb() As Web
+        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase
+        Dim manager As HttpRequestManager = CType(Activator.CreateInstance(GetType(HttpRequestManager), True), HttpRequestManager)
+        Dim setField = Sub(name As String, value As Object) GetType(HttpRequestManager).GetField(name, flags).SetValue(manager, value)
+        setField("_credentials", New NetworkCredential("admin", "admin-pw", "TEST"))
+        setField("_provider", StsProvider.Default)
+        setField("_authenticationMode", Pelvera.SharePoint.Remoting.AuthenticationManagement.AuthenticationMode.Windows)
+        For Each kind As Type In New Type() {GetType(SoapRequestManager), GetType(RestRequestManager), GetType(CSOMRequestManager), GetType(RpcRequestManager)}
+            setField("_remoteManager" & kind.Name.Replace("RequestManager", ""), Activator.CreateInstance(kind, flags, Nothing, New Object() {manager}, Nothing))
+        Next
+        Return New Web(manager.Connect(_siteUrl))
+    End Function
+
     <Fact>
     Public Sub PickedFolderGoesIntoTheTaskUnderTheChosenLibrary()
         Dim source As String = Path.Combine(_root, "share", "Reports")
         Directory.CreateDirectory(source)
         System.IO.File.WriteAllText(Path.Combine(source, "summary.txt"), "the summary")
-        Const siteUrl As String = "http://127.0.0.1/sites/importer"
-        Dim library As New RemoteList() With {.Title = "Shared Documents", .ID = Guid.NewGuid(), .Url = siteUrl & "/Shared Documents"}
-        Dim web As New Web() With {.Url = siteUrl}
-        web.Lists.Add(library)
+        Dim web As Web = ConnectWeb()
+        Dim library As RemoteList = web.Lists.Single()
         ' A file-system import task (the type whose items are keyed by source and destination), its items kept in memory.
         Dim task As New TaskSettings("", Res.TASK_COMMAND_LINE)
         task.TaskName = "PickItems"
-        task.Site.URL = siteUrl
+        task.Site.URL = _siteUrl
         task.IsPagewiseWork = True
 
         Using dialog As New SelectItemsDialog()
@@ -65,7 +101,7 @@ Public Class SelectItemsDialogTests
             Dim destinationTree As TreeView = Find(Of TreeView)(dialog, "DestinationTreeView")
             WaitFor(Function() destinationTree.Nodes.Count > 0)
             ' Shown: the destination web and its library, the source roots.
-            Assert.Equal(library.Title, destinationTree.Nodes(0).Nodes(0).Text)
+            Assert.Equal("Shared Documents", destinationTree.Nodes(0).Nodes(0).Text)
             Dim sourceTree As TreeView = Find(Of TreeView)(dialog, "SourceTreeView")
             Assert.NotEmpty(sourceTree.Nodes)
 
@@ -85,8 +121,8 @@ Public Class SelectItemsDialogTests
             Dim item As DataRow = task.ItemsToImport.ContentTable.Rows(0)
             Assert.Equal(source, CStr(item(3)))
             Assert.Equal(library.Url & "/2024", CStr(item(4)))
-            Assert.Equal(library.ID.ToString(), CStr(item(11)))
-            Assert.Equal(library.Title, CStr(item(12)))
+            Assert.Equal(library.GetID().ToString(), CStr(item(11)))
+            Assert.Equal("Shared Documents", CStr(item(12)))
             dialog.Close()
         End Using
     End Sub

@@ -1,9 +1,9 @@
 ' The item-selection dialog's (Pelvera/Dockit/UIManagement/Dialogs/SelectItemsDialog) half that no file of the first
 ' commit holds, written from what its five halves and its designer call: its task settings and web, the names of its
-' processes and nodes, the icon helpers over the shell's SHGetFileInfo, the totals of the items chosen, and the
+' processes and nodes, the icon and file-type helpers (managed: Mono has no shell), the totals of the items chosen, and the
 ' constants, enums and resource names its halves read (texts are placeholders: their own names). The destination
-' tree (DestinationTreeView over the Repositories.Sharepoint.Management views) is written beside it: the destination
-' web and its libraries, with the settings the dialog's designer sets.
+' tree (DestinationTreeView over the Repositories.Sharepoint.Management views) is written beside it, with the settings
+' the dialog's designer sets; the destination web and its libraries are 032's connected SPWeb and its SPLists.
 Imports System.Runtime.InteropServices
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.Windows.Application.Logging
@@ -24,11 +24,33 @@ End Namespace
 
 Namespace Pelvera.Dockit
 
-    ''' <summary>The destination web of a task: its address, its connection and the libraries it holds.</summary>
+    ''' <summary>
+    ''' The destination web of a task: 032's connected web (SPWeb, as HttpRequestManager.Connect hands it out) under the
+    ''' names the dialog calls: its address, its connection and its libraries.
+    ''' </summary>
     Public Class Web
-        Public Property Url As String
-        Public Property RequestManager As WebRequestManager
-        Public Property Lists As New List(Of RemoteList)
+        Private ReadOnly _web As Pelvera.SharePoint.Remoting.SPWeb
+
+        Public Sub New(ByVal web As Pelvera.SharePoint.Remoting.SPWeb)
+            _web = web
+            RequestManager = New WebRequestManager(Me, web.RequestManager)
+        End Sub
+
+        Public ReadOnly Property Url As String
+            Get
+                Return _web.Url
+            End Get
+        End Property
+
+        Public ReadOnly Property RequestManager As WebRequestManager
+
+        ''' <summary>The web's libraries (its lists of the document library base type).</summary>
+        Public ReadOnly Property Lists As List(Of RemoteList)
+            Get
+                Return _web.Lists.Cast(Of Pelvera.SharePoint.Remoting.SPList)().Where(Function(list) list.BaseType = 1).
+                    Select(Function(list) New RemoteList(list, Url)).ToList()
+            End Get
+        End Property
 
         ''' <summary>The web as seen from a destination path below it (the path's library is looked up in it).</summary>
         Public Function EnsureWeb(ByVal destinationPath As String) As RemoteWeb
@@ -36,31 +58,50 @@ Namespace Pelvera.Dockit
         End Function
     End Class
 
-    ''' <summary>The connection of a destination web.</summary>
+    ''' <summary>The connection of a destination web: the request manager that connected it.</summary>
     Public Class WebRequestManager
-        Public Property Connection As Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager
-        Public Property Web As Web
+        Private ReadOnly _web As Web
+
+        Public Sub New(ByVal web As Web, ByVal connection As Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager)
+            _web = web
+            Me.Connection = connection
+        End Sub
+
+        Public ReadOnly Property Connection As Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager
 
         ''' <summary>The web that holds a file's URL (this connection's web), or Nothing with the reason.</summary>
         Public Function GetFileObject(ByVal fileUrl As String, ByRef errorMessage As String, ByVal state As Object) As Web
-            If Web IsNot Nothing AndAlso Not String.IsNullOrEmpty(Web.Url) AndAlso fileUrl.StartsWith(Web.Url, StringComparison.OrdinalIgnoreCase) Then Return Web
+            If fileUrl.StartsWith(_web.Url, StringComparison.OrdinalIgnoreCase) Then Return _web
             errorMessage = fileUrl
             Return Nothing
         End Function
     End Class
 
-    ''' <summary>A library of a destination web.</summary>
+    ''' <summary>A library of a destination web (032's SPList) under the names the dialog calls.</summary>
     Public Class RemoteList
-        Public Property Title As String
-        Public Property ID As Guid
-        Public Property Url As String
+        Private ReadOnly _list As Pelvera.SharePoint.Remoting.SPList
+        Private ReadOnly _webUrl As String
+
+        Public Sub New(ByVal list As Pelvera.SharePoint.Remoting.SPList, ByVal webUrl As String)
+            _list = list
+            _webUrl = webUrl
+        End Sub
+
+        ''' <summary>The library's address: its absolute URL, or its folder on the web's server where the lists' reply gave only that.</summary>
+        Public ReadOnly Property Url As String
+            Get
+                If Not String.IsNullOrEmpty(_list.AbsoluteUrl) Then Return _list.AbsoluteUrl
+                If String.IsNullOrEmpty(_list.OriginalServerRelativeUrl) Then Return Nothing
+                Return New Uri(_webUrl).GetLeftPart(UriPartial.Authority) & _list.OriginalServerRelativeUrl
+            End Get
+        End Property
 
         Public Function GetTitle() As String
-            Return Title
+            Return _list.Title
         End Function
 
         Public Function GetID() As Guid
-            Return ID
+            Return _list.ID
         End Function
     End Class
 
@@ -153,8 +194,8 @@ Namespace Pelvera.Dockit.Repositories.Sharepoint.Management.Views
                 .Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.Web}
             If SitePath IsNot Nothing AndAlso LoadLists Then
                 For Each list As Pelvera.Dockit.RemoteList In SitePath.Lists
-                    root.Nodes.Add(New Pelvera.Dockit.UIManagement.Dialogs.SharePointTreeNode() With {.Text = list.Title, .Url = list.Url,
-                        .ItemID = list.ID, .Site = SiteUrl, .Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.List})
+                    root.Nodes.Add(New Pelvera.Dockit.UIManagement.Dialogs.SharePointTreeNode() With {.Text = list.GetTitle(), .Url = list.Url,
+                        .ItemID = list.GetID(), .Site = SiteUrl, .Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.List})
                 Next
             End If
             Nodes.Add(root)
@@ -281,11 +322,9 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
         ''' </summary>
         Private Const ExecutionDetails As String = "ContentSize"
 
-        ' Win32 shell file information (GetFileType, GetIcon).
+        ' The shell's file information (GetFileType).
         Private Const MAX_PATH As Integer = 260
         Private Const FILE_ATTRIBUTE_NORMAL As Integer = &H80
-        Private Const SHGFI_ICON As UInteger = &H100UI
-        Private Const SHGFI_SMALLICON As UInteger = &H1UI
 
         <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
         Private Structure SHFILEINFO1
@@ -296,12 +335,14 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
         End Structure
 
-        <DllImport("shell32.dll", CharSet:=CharSet.Auto)>
+        ''' <summary>
+        ''' The file information GetFileType asks for, without the shell (Mono has none): the type name of the file's
+        ''' extension as the shell names a type it has no entry for ("TXT File"), or "File".
+        ''' </summary>
         Private Shared Function SHGetFileInfo(ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO1, ByVal cbFileInfo As Integer, ByVal uFlags As UInteger) As Integer
-        End Function
-
-        <DllImport("shell32.dll")>
-        Private Shared Function SHGetKnownFolderPath(<MarshalAs(UnmanagedType.LPStruct)> ByVal rfid As Guid, ByVal dwFlags As UInteger, ByVal hToken As IntPtr, ByRef ppszPath As IntPtr) As Integer
+            Dim extension As String = IO.Path.GetExtension(pszPath).TrimStart("."c).ToUpperInvariant()
+            psfi.szTypeName = If(extension.Length = 0, "File", extension & " File")
+            Return 1
         End Function
 
         Private m_TaskSettings As Pelvera.Dockit.Importing.Model.TaskSettings
@@ -406,31 +447,13 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             Return SourceTreeView.Nodes.Count > 0 AndAlso SourceTreeView.Nodes(0).Text = My.Resources.Desktop
         End Function
 
-        ''' <summary>The path of a known folder (the shell's folder id), or "" when the shell has none.</summary>
+        ''' <summary>The path of a known folder (the shell's folder id): "" without the shell; the callers' own paths take its place.</summary>
         Private Function GetKnownFolder(ByVal folderId As Guid) As String
-            Dim pathPointer As IntPtr = IntPtr.Zero
-            Try
-                If SHGetKnownFolderPath(folderId, 0, IntPtr.Zero, pathPointer) = 0 Then
-                    Return Marshal.PtrToStringUni(pathPointer)
-                End If
-            Catch ex As Exception
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(Pelvera.DMS.Constants.MODULE_NAME, NameOf(GetKnownFolder), ex.Message)
-            Finally
-                If pathPointer <> IntPtr.Zero Then Marshal.FreeCoTaskMem(pathPointer)
-            End Try
             Return String.Empty
         End Function
 
-        ''' <summary>The icon of a file or folder; the shell's small icon, else the icon of the file's type.</summary>
+        ''' <summary>The icon of a file or folder: the icon of the file's type, else the system's.</summary>
         Private Function GetIcon(ByVal path As String) As Icon
-            Try
-                Dim shfi As New SHFILEINFO1()
-                If SHGetFileInfo(path, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_SMALLICON) <> 0 AndAlso shfi.hIcon <> IntPtr.Zero Then
-                    Return CType(Icon.FromHandle(shfi.hIcon).Clone(), Icon)
-                End If
-            Catch ex As Exception
-                ' no shell here: the file's own icon below
-            End Try
             If IO.File.Exists(path) Then Return Icon.ExtractAssociatedIcon(path)
             Return SystemIcons.WinLogo
         End Function
