@@ -14,5 +14,12 @@ namespace Pelvera.DocKIT.Controls
         {
             return TemplateExists(templateName);
         }
+
+        // 022's lookup settings page (AllListUpdatingWizard/LookupSettingsView) creates its create-new template with
+        // this: the template saved under its name (Save writes its file in a folder of that name).
+        public void CreateMapping()
+        {
+            Save();
+        }
     }
 }

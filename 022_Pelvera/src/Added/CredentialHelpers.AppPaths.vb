@@ -46,6 +46,12 @@ Namespace CredentialHelpers
             End Get
         End Property
 
+        ''' <summary>The program's settings folder with a trailing separator, where 020's mapping templates are saved
+        ''' (AllListUpdatingWizard/LookupSettingsView appends its template, user, domain and permission folder names).</summary>
+        Public Shared Function GetApplicationFolder() As String
+            Return Global.DocumentTools.AppStorage.SettingsFolder.TrimEnd(Path.DirectorySeparatorChar, "\"c) & Path.DirectorySeparatorChar
+        End Function
+
         ''' <summary>Splits DOMAIN\user or user@domain into its user and domain names.</summary>
         Public Shared Function GetEncodedUserName(ByVal account As String, ByRef userName As String, ByRef domainName As String) As Boolean
             Return Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(account, userName, domainName)

@@ -24,6 +24,12 @@ Namespace CredentialHelpers
             Return Pelvera.DMS.GridView.LockWindowUpdate(handle)
         End Function
 
+        ''' <summary>The same redraw lock under the name that AllListUpdatingWizard/LookupSettingsView calls at the start and
+        ''' end of Load, where its twin (027's MappingPage) takes GridView.LockWindowUpdate.</summary>
+        Public Shared Function SetWaitCursor(ByVal handle As IntPtr) As Boolean
+            Return Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Function
+
     End Class
 
 End Namespace

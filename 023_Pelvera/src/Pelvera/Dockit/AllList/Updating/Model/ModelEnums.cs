@@ -57,7 +57,11 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         AppendToExcelValue,
         UseModel,
         UseMappingTemplate,
-        UpdateWithoutMapping
+        UpdateWithoutMapping,
+        // 022's lookup settings page (AllListUpdatingWizard/LookupSettingsView): its create-new-mapping entry is the
+        // default mapping, a chosen template is the template the runner reads by TemplateName.
+        New1 = Default,
+        Existing = UseTemplate
     }
 
     public enum MetadataOptions
@@ -73,7 +77,10 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         OverwriteExistingItems,
         AppendToExistingItems,
         AppendTextAtTop,
-        ColumnMapping
+        ColumnMapping,
+        // 022's lookup settings page (AllListUpdatingWizard/LookupSettingsView): its Yes (import the metadata) and No.
+        First = ImportAll,
+        None = DoNotImport
     }
 
     public enum SiteCredentialType
