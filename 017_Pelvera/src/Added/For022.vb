@@ -50,3 +50,19 @@ Namespace usynL
     End Class
 
 End Namespace
+
+' The error-log source under the name that 022's AllListUpdatingWizard/ExportTaskSettingsView writes with (declared in no
+' file): the product's short name, the source the other pages log under.
+Namespace Pelvera.Windows.Application.Usage
+
+    Partial Public Class Product
+
+        Public Shared ReadOnly Property DefaultErrorSource() As String
+            Get
+                Return ShortName
+            End Get
+        End Property
+
+    End Class
+
+End Namespace

@@ -77,6 +77,19 @@ Namespace CredentialHelpers
             Pelvera.DMS.TaskManager.RunTaskNow = runNow
         End Sub
 
+        ' The three checks above under the names that AllListUpdatingWizard/ExportTaskSettingsView calls at the same places.
+        Public Shared Function IsValidName(ByVal taskName As String) As Boolean
+            Return IsValidTaskName(taskName)
+        End Function
+
+        Public Function TaskExists(ByVal taskName As String) As Boolean
+            Return IsAutoExportExists(taskName)
+        End Function
+
+        Public Shared Sub IsCopyToClipBoard(ByVal runNow As Boolean)
+            ConfigureToDosTask(runNow)
+        End Sub
+
     End Class
 
 End Namespace

@@ -55,6 +55,35 @@ Namespace CredentialHelpers
             Return GetAllStoredUserProfileName(sortAsListed)
         End Function
 
+        ' The same calls under the names that AllListUpdatingWizard/ExportTaskSettingsView uses; Save keeps its result,
+        ' which the page reads afterwards with LastSaveSucceeded.
+        Private Shared _lastSaveSucceeded As Boolean = True
+
+        Public Shared Function Exists(ByVal profile As String) As Boolean
+            Return UserProfileExistsInToolCache(profile)
+        End Function
+
+        Public Shared Sub Save(ByVal profile As String, ByVal password As String)
+            _lastSaveSucceeded = AddUserCredential(profile, password)
+        End Sub
+
+        Public Shared Function LastSaveSucceeded() As Boolean
+            Return _lastSaveSucceeded
+        End Function
+
+        Public Shared Sub Update(ByVal profile As String, ByVal password As String)
+            _lastSaveSucceeded = UpdateUsernamePassword(profile, password)
+        End Sub
+
+        Public Shared Function GetCredentials(ByVal sortAsListed As Boolean) As String()
+            Return GetAllStoredUserProfileName(sortAsListed)
+        End Function
+
+        ''' <summary>The account that runs the program (DOMAIN\user), which the page offers as the default context.</summary>
+        Public Shared Function GlobalCredentialName() As String
+            Return Environment.UserDomainName & "\" & Environment.UserName
+        End Function
+
     End Class
 
 End Namespace

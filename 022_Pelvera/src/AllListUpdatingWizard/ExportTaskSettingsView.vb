@@ -286,8 +286,8 @@ Partial Public Class ExportTaskSettingsView
         If Me.optCreateSchedule.Checked = True Then
             ' The error is raised only when the one-argument check finds the name and the check
             ' with False does not. Read-only and editable names get different messages.
-            If Schedule.ScheduleTaskSettings.IsTaskExists(Me.txtExportTaskName.Text.Trim()) = True Then
-                If Schedule.ScheduleTaskSettings.IsTaskExists(Me.txtExportTaskName.Text.Trim(), False) = False Then
+            If ScheduleTaskSettings.IsTaskExists(Me.txtExportTaskName.Text.Trim()) = True Then
+                If ScheduleTaskSettings.IsTaskExists(Me.txtExportTaskName.Text.Trim(), False) = False Then
                     If Me.txtExportTaskName.ReadOnly = True Then
                         MessageBox.Show(My.Resources.TaskNameTaskExists & Me.txtExportTaskName.Text.Trim() & My.Resources.TaskNameTaskExists1, title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Else
@@ -315,7 +315,7 @@ Partial Public Class ExportTaskSettingsView
             End If
             'The following check helps us understand user has clicked (Forgot or Change Password button) or not
             If (Me.txtRunAs.Text.Trim() <> runAsUser OrElse Me.mTaskSettings.ScheduleSettings.UserName <> runAsUser OrElse ((Me.mTaskSettings.ScheduleSettings.HasPasswordChanged AndAlso Me.mTaskSettings.ScheduleSettings.Password = "") Or Me.mTaskSettings.ScheduleSettings.Password.Trim().Length = 0)) Then
-                Dim screen2 As New Schedule.SchedulePasswordDialog(Me.mTaskSettings.ScheduleSettings)
+                Dim screen2 As New SchedulePasswordDialog(Me.mTaskSettings.ScheduleSettings)
                 If screen2.ShowDialog(Me.FindForm) = Windows.Forms.DialogResult.OK Then
                     Me.IsDirty = True
                     screen2.DoDataExchange(False)
@@ -548,7 +548,7 @@ Partial Public Class ExportTaskSettingsView
 
     Private Sub PasswordButtonClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPassword.Click
 
-        Dim screen As New Schedule.SchedulePasswordDialog(Me.mTaskSettings.ScheduleSettings)
+        Dim screen As New SchedulePasswordDialog(Me.mTaskSettings.ScheduleSettings)
         If screen.ShowDialog(Me.FindForm) = Windows.Forms.DialogResult.OK Then
             Me.Refresh()
             Me.IsDirty = True
@@ -560,7 +560,7 @@ Partial Public Class ExportTaskSettingsView
     End Sub
 
     Private Sub AdvanceButtonClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdvanced.Click
-        Dim screen As New Schedule.ScheduleAdvancedOptionsDialog(Me.mTaskSettings.ScheduleSettings)
+        Dim screen As New ScheduleAdvancedOptionsDialog(Me.mTaskSettings.ScheduleSettings)
         screen.DoDataExchange(True)
         If screen.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
             Me.Refresh()
@@ -572,7 +572,7 @@ Partial Public Class ExportTaskSettingsView
     End Sub
 
     Private Sub SelectMonthsButtonClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectMonths.Click
-        Dim screen As New Schedule.ScheduleMonthOptionsDialog(Me.mTaskSettings.ScheduleSettings)
+        Dim screen As New ScheduleMonthOptionsDialog(Me.mTaskSettings.ScheduleSettings)
 
         screen.DoDataExchange(True)
         If screen.ShowDialog(Me.FindForm) = Windows.Forms.DialogResult.OK Then
@@ -1045,8 +1045,8 @@ Partial Public Class ExportTaskSettingsView
                     ' The item index is cast straight to the enum. The items First to Last and
                     ' Sunday to Day must stay in the enum's order, and
                     ' InitializeScheduleUserContext casts back the same way.
-                    Me.mTaskSettings.ScheduleSettings.WeekPart = CType(Me.cmbWeekPart.SelectedIndex, Schedule.ScheduleTaskWeekPart)
-                    Me.mTaskSettings.ScheduleSettings.WeekDays = CType(Me.cmbDayOfWeek.SelectedIndex, Schedule.ScheduleTaskWeekDays)
+                    Me.mTaskSettings.ScheduleSettings.WeekPart = CType(Me.cmbWeekPart.SelectedIndex, ScheduleTaskWeekPart)
+                    Me.mTaskSettings.ScheduleSettings.WeekDays = CType(Me.cmbDayOfWeek.SelectedIndex, ScheduleTaskWeekDays)
                 End If
 
             Case My.Resources.One_Time

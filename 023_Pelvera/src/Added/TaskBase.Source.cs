@@ -44,5 +44,25 @@ namespace Pelvera.DocKIT.AllList
             get { return ActionType; }
             set { ActionType = value; }
         }
+
+        /// <summary>AllListUpdatingWizard/ExportTaskSettingsView: a task may not carry the product's name (short name)
+        /// nor its full name.</summary>
+        public static string ProductName
+        {
+            get { return Pelvera.Windows.Application.Usage.Product.ShortName; }
+        }
+
+        /// <summary>AllListUpdatingWizard/ExportTaskSettingsView: the product's full name (see ProductName).</summary>
+        public static string ProductLegacyTaskName
+        {
+            get { return Pelvera.Windows.Application.Usage.Product.Name; }
+        }
+
+        /// <summary>AllListUpdatingWizard/ExportTaskSettingsView: the task name.</summary>
+        [XmlIgnore]
+        public string Name
+        {
+            get { return TaskName; }
+        }
     }
 }

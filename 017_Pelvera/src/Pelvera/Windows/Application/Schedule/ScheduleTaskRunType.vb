@@ -51,6 +51,9 @@ Namespace Pelvera.Windows.Application.Schedule
         Startup = RunAtStartup
         LogOn = RunAtLogon
         IdleComputer = RunOnIdle
+        ' The same run types under the names of the list updater's export task page (022 AllListUpdatingWizard/ExportTaskSettingsView).
+        MonthDayOfWeek = RunMonthlyDayOfWeek
+        OnIdle = RunOnIdle
     End Enum
 
 End Namespace
