@@ -46,6 +46,12 @@ Namespace CredentialHelpers
             End Get
         End Property
 
+        ''' <summary>The program's settings folder with a trailing separator, where 020's mapping templates are saved
+        ''' (AllListUpdatingWizard/LookupSettingsView appends its template, user, domain and permission folder names).</summary>
+        Public Shared Function GetApplicationFolder() As String
+            Return Global.DocumentTools.AppStorage.SettingsFolder.TrimEnd(Path.DirectorySeparatorChar, "\"c) & Path.DirectorySeparatorChar
+        End Function
+
         ''' <summary>Splits DOMAIN\user or user@domain into its user and domain names.</summary>
         Public Shared Function GetEncodedUserName(ByVal account As String, ByRef userName As String, ByRef domainName As String) As Boolean
             Return Pelvera.DMS.ProfileManagerBase.SplitUserAndDomain(account, userName, domainName)
@@ -69,6 +75,19 @@ Namespace CredentialHelpers
         ''' <summary>Whether the task runs as soon as the wizard closes (as the other schedule pages set TaskManager.RunTaskNow).</summary>
         Public Shared Sub ConfigureToDosTask(ByVal runNow As Boolean)
             Pelvera.DMS.TaskManager.RunTaskNow = runNow
+        End Sub
+
+        ' The three checks above under the names that AllListUpdatingWizard/ExportTaskSettingsView calls at the same places.
+        Public Shared Function IsValidName(ByVal taskName As String) As Boolean
+            Return IsValidTaskName(taskName)
+        End Function
+
+        Public Function TaskExists(ByVal taskName As String) As Boolean
+            Return IsAutoExportExists(taskName)
+        End Function
+
+        Public Shared Sub IsCopyToClipBoard(ByVal runNow As Boolean)
+            ConfigureToDosTask(runNow)
         End Sub
 
     End Class
