@@ -59,7 +59,7 @@ End Class
 ''' <summary>
 ''' The page type the wizard forms read a shown page's ViewName through.
 ''' </summary>
-Public Class WizardView
+Partial Public Class WizardView
     Inherits FormView
 
     Public Sub New()

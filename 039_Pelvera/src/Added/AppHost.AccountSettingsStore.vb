@@ -26,6 +26,12 @@ Namespace AppHost
             Return TaskManagerBase.CommonUserDataPath
         End Function
 
+        ''' <summary>The folder the publish wizard saves a file into before opening it (FileExportTask.SaveStreamAndOpen):
+        ''' the user's own data folder.</summary>
+        Public Shared Function GetExportFolder() As String
+            Return System.IO.Path.Combine(TaskManagerBase.CommonUserDataPath, "Export")
+        End Function
+
         ''' <summary>The product instance name that the site activity service (004's ServiceHostController) puts in its
         ''' pipe address: the product's short name, else the program's file name.</summary>
         Public Shared Function GetXPlicaServiceName() As String
