@@ -40,4 +40,15 @@ Partial Public Class WizardView
 
 End Class
 
+Partial Public Class WizardPageBase
+
+    ''' <summary>
+    ''' Marks the page changed or unchanged (ExportTaskView: a later page built from settings an earlier page changed).
+    ''' </summary>
+    Public Sub SetDirty(ByVal value As Boolean)
+        IsDirty = value
+    End Sub
+
+End Class
+
 End Namespace

@@ -7,6 +7,7 @@ Namespace usynL
 
 Public MustInherit Class ExportViewBase
     Inherits FormViewNavigator
+    Implements IViewHost
 
     ''' <summary>
     ''' The values TaskWizardForm's buttons hand to Navigate.
@@ -92,8 +93,8 @@ Public MustInherit Class ExportViewBase
     ''' <summary>
     ''' The sites the connection pages opened (IViewHost's SourceWeb/DestinationWeb).
     ''' </summary>
-    Public Property SourceLocation() As SiteConnection
-    Public Property DestinationLocation() As SiteConnection
+    Public Property SourceLocation() As SiteConnection Implements IViewHost.SourceWeb
+    Public Property DestinationLocation() As SiteConnection Implements IViewHost.DestinationWeb
 
     ''' <summary>
     ''' Navigate under the form's values: NEXT and BACK are NavigatorBase's next and back.

@@ -4,7 +4,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 
 Namespace ExportWizard
 Partial Public Class DestinationSitePage
-    Implements usynL.IWizardPage
+    Implements usynL.IWizardPage, IResettable
 
     Private m_taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
     Private dest As SiteConnection
@@ -538,7 +538,7 @@ Partial Public Class DestinationSitePage
 
 #End Region
 
-    Public Sub Reset()
+    Public Sub Reset() Implements IResettable.Reset
         SiteUrlTextBox.Tag = Nothing
         IsDirty = True
     End Sub

@@ -216,7 +216,7 @@ Partial Public Class ExportTaskView
             End If
         Catch ex As Exception
             ' Errors are logged and not rethrown, so the user can still leave the page.
-            Logging.LogManager.GetLogger().WriteToLog(Strings2.XPlicaLogName, Strings2.BeforeDeactivateCategory, ex.Message)
+            Global.Logging.LogManager.GetLogger().WriteToLog(Strings2.XPlicaLogName, Strings2.BeforeDeactivateCategory, ex.Message)
         Finally
             ' Always clears the flag and calls the base, even after an error, so the next page
             ' change starts clean.
