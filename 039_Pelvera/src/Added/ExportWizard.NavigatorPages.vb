@@ -1,0 +1,64 @@
+' Written: the four pages that the publish wizard's navigators create and that no file declares (App\ExportTasks
+' ExportTaskView.CreateFormView and Ca5pW.vb's WebCopyTaskView/BulkWebTaskView). No page of the first commit stands at
+' their steps under another name (ExportWizard\CredentialsPage, which no navigator creates, edits the source and the
+' destination sign-in at once, so it is neither Hrmy4Z nor Csh83Z alone; App\Export\Ui SiteCredentialPage and
+' DestinationSitePage hand their sites to a ReferenceSelection.ExportWizardContext, which these navigators are not: they
+' are IExportTaskHost). The navigators ask only the constructor of
+' them (ViewName, SetDirty and the button flags come from usynL.WizardPageBase); their controls are in no file.
+Imports Pelvera.XPlica.Exporting.Model
+
+Namespace ExportWizard
+
+    ''' <summary>The first page of the three navigators (ExportTaskView's key MigrateDestinationSelectForm).</summary>
+    Public Class ExportViewDh
+        Inherits usynL.WizardPageBase
+
+        Private ReadOnly m_taskSettings As TaskSettings
+
+        Public Sub New(ByVal viewName As String, ByVal settings As TaskSettings)
+            MyBase.New(viewName)
+            m_taskSettings = settings
+        End Sub
+
+    End Class
+
+    ''' <summary>ExportTaskView's page under the key MigrateXPlicaSearchSettings (reset when the version or lookup page changes).</summary>
+    Public Class ExportViewBmpzuz
+        Inherits usynL.WizardPageBase
+
+        Private ReadOnly m_taskSettings As TaskSettings
+
+        Public Sub New(ByVal viewName As String, ByVal settings As TaskSettings)
+            MyBase.New(viewName)
+            m_taskSettings = settings
+        End Sub
+
+    End Class
+
+    ''' <summary>The second page of the web copy and bulk navigators (Ca5pW.vb).</summary>
+    Public Class Hrmy4Z
+        Inherits usynL.WizardPageBase
+
+        Private ReadOnly m_taskSettings As TaskSettings
+
+        Public Sub New(ByVal viewName As String, ByVal settings As TaskSettings)
+            MyBase.New(viewName)
+            m_taskSettings = settings
+        End Sub
+
+    End Class
+
+    ''' <summary>The third page of the web copy and bulk navigators (Ca5pW.vb).</summary>
+    Public Class Csh83Z
+        Inherits usynL.WizardPageBase
+
+        Private ReadOnly m_taskSettings As TaskSettings
+
+        Public Sub New(ByVal viewName As String, ByVal settings As TaskSettings)
+            MyBase.New(viewName)
+            m_taskSettings = settings
+        End Sub
+
+    End Class
+
+End Namespace
