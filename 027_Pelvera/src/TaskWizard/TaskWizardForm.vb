@@ -1,5 +1,6 @@
 Namespace TaskWizard
 Partial Friend Class TaskWizardForm
+    Implements ImportModel.TaskManagementMainForm
 
     Public Sub New()
         InitializeComponent()
@@ -40,7 +41,7 @@ Partial Friend Class TaskWizardForm
     ''' <summary>
     ''' Stays Nothing until the form's Load event has run.
     ''' </summary>
-    Public ReadOnly Property TaskSettings() As ImportModel.ContentSource
+    Public ReadOnly Property TaskSettings() As ImportModel.ContentSource Implements ImportModel.TaskManagementMainForm.Tasksettings
         Get
             Return m_TaskSettings
         End Get
