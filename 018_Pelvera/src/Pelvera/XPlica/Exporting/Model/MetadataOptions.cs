@@ -8,6 +8,8 @@ namespace Pelvera.XPlica.Exporting.Model
         IgnoreSelected,
         // The names that 039's task wizard pages use.
         AllFields = ImportAll,
+        // 039's publish wizard metadata page: the metadata of each document from the metadata file.
+        Document = ImportAll,
         // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
         // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
         CreateAndPopulate = 4,
