@@ -80,11 +80,11 @@ Namespace Pelvera.Dockit.UIManagement.Wizard
         End Sub
 
         Private Sub NextButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _nextButton.Click
-            _navigator.Navigate(NavigatorBase.NAVIGATE_NEXT)
+            _navigator.Navigate(WizardNavigationTypes.[Next])
         End Sub
 
         Private Sub BackButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _backButton.Click
-            _navigator.Navigate(NavigatorBase.NAVIGATE_BACK)
+            _navigator.Navigate(WizardNavigationTypes.Back)
         End Sub
 
         Private Sub CancelButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _cancelButton.Click
@@ -93,7 +93,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard
 
         ''' <summary>Saves the task once the navigator accepts Finish; the dialog stays open otherwise.</summary>
         Private Sub FinishButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _finishButton.Click
-            If _navigator.Navigate(NavigatorBase.NAVIGATE_FINISH) Then
+            If _navigator.Navigate(WizardNavigationTypes.Finish) Then
                 If TaskSettings IsNot Nothing Then TaskSettings.Save()
                 Me.DialogResult = DialogResult.OK
             End If
