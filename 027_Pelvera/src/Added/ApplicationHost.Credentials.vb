@@ -28,7 +28,7 @@ Namespace ApplicationHost
     End Class
 
     ''' <summary>The program's folders as the other version's pages name them.</summary>
-    Public NotInheritable Class AppDirectories
+    Partial Public NotInheritable Class AppDirectories
 
         Private Sub New()
         End Sub

@@ -42,7 +42,7 @@ Namespace AppEnvironmentHost
     ''' Back leaves it as it is.
     ''' </summary>
     Public MustInherit Class IWizardPageNavigator
-        Implements IDisposable
+        Implements IDisposable, SourceModels.FillInWizard
 
         Private ReadOnly _pages As New List(Of WizardFramework.WizardPageBase)
         Private _containerPanel As Panel
@@ -55,7 +55,18 @@ Namespace AppEnvironmentHost
 
         Protected Sub AddPage(ByVal page As WizardFramework.WizardPageBase)
             _pages.Add(page)
+            Dim wizardPage As ReportData.WizardPageBase = TryCast(page, ReportData.WizardPageBase)
+            If wizardPage IsNot Nothing Then wizardPage.Wizard = Me
         End Sub
+
+        ''' <summary>The wizard context of the navigator's task (the pages on WizardContext read and write the task through it).</summary>
+        Public ReadOnly Property SelectedFillInfield As ApplicationHost.Document Implements SourceModels.FillInWizard.SelectedFillInfield
+            Get
+                Dim owner As ImportModel.ITaskSettingsReceiver = TryCast(Me, ImportModel.ITaskSettingsReceiver)
+                If owner Is Nothing OrElse owner.Tasksettings Is Nothing Then Return Nothing
+                Return owner.Tasksettings.WizardContext
+            End Get
+        End Property
 
         Public ReadOnly Property PageCount As Integer
             Get
@@ -83,7 +94,7 @@ Namespace AppEnvironmentHost
         End Sub
 
         ''' <summary>A page's values changed: it is written back when the wizard leaves it or finishes.</summary>
-        Public Overridable Sub SetDirty(ByVal page As WizardFramework.WizardPageBase)
+        Public Overridable Sub SetDirty(ByVal page As WizardFramework.WizardPageBase) Implements SourceModels.FillInWizard.SetDirty
             page.IsDirty = True
         End Sub
 

@@ -6,6 +6,10 @@ namespace Pelvera.Dockit.Importing.Model
 		AlwaysAddNewValues,
 		UseSharePointDefault,
 		// 027's mapping-load page resets it to [Nothing], the enum's zero (Visual Basic's Nothing for an enum).
-		Nothing = DoNotAddNewValues
+		Nothing = DoNotAddNewValues,
+		// 027's task page (App/Credentials/FillInFieldPage) names its three append radios' values so, in their order.
+		Overwrite = AlwaysAddNewValues,
+		Append = DoNotAddNewValues,
+		Pivot = UseSharePointDefault
 	}
 }
