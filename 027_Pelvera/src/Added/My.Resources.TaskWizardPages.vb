@@ -1,5 +1,5 @@
 ' The resource strings of the task wizard's page FillInFieldPage (its designer reads Global.My.Resources.Resources.*):
-' no resource file of the first commit holds them. Placeholders, their own names.
+' no resource file of the first commit holds them. Placeholders, their own names (the file dialog's filter with "|*.*").
 Namespace My.Resources
     Partial Friend Module Resources
         Friend ReadOnly Property COLA() As String
@@ -189,7 +189,7 @@ Namespace My.Resources
         End Property
         Friend ReadOnly Property CSVFILTER() As String
             Get
-                Return NameOf(CSVFILTER)
+                Return NameOf(CSVFILTER) & "|*.*"
             End Get
         End Property
         Friend ReadOnly Property SELECTCOLUMNDEFAULT01() As String

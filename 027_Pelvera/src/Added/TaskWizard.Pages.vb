@@ -215,11 +215,39 @@ Namespace ApplicationHost
     ''' <summary>The data source of a fill-in field: a file (its path), the sheet (list) read, its key columns and how
     ''' values are added.</summary>
     Public Class FillInSource
-        Public Overridable Property CSVFileName As String = String.Empty
-        Public Overridable Property MicrosoftListName As String = String.Empty
+        Private _fileName As String = String.Empty
+        Private _listName As String = String.Empty
+        Private _appendType As Pelvera.Dockit.Importing.Model.FillInFieldAppendType = Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault
+
+        Public Overridable Property CSVFileName As String
+            Get
+                Return _fileName
+            End Get
+            Set(ByVal value As String)
+                _fileName = value
+            End Set
+        End Property
+
+        Public Overridable Property MicrosoftListName As String
+            Get
+                Return _listName
+            End Get
+            Set(ByVal value As String)
+                _listName = value
+            End Set
+        End Property
+
         Public Property KeyColumn As String = String.Empty
         Public Property DBKeyColumn As String = String.Empty
-        Public Overridable Property FillInFieldAppendType As Pelvera.Dockit.Importing.Model.FillInFieldAppendType = Pelvera.Dockit.Importing.Model.FillInFieldAppendType.UseSharePointDefault
+
+        Public Overridable Property FillInFieldAppendType As Pelvera.Dockit.Importing.Model.FillInFieldAppendType
+            Get
+                Return _appendType
+            End Get
+            Set(ByVal value As Pelvera.Dockit.Importing.Model.FillInFieldAppendType)
+                _appendType = value
+            End Set
+        End Property
     End Class
 
     ''' <summary>A task's metadata file as the fill-in page's source: the file, its sheet and the append mode are the
