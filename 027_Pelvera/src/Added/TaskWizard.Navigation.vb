@@ -55,8 +55,6 @@ Namespace AppEnvironmentHost
 
         Protected Sub AddPage(ByVal page As WizardFramework.WizardPageBase)
             _pages.Add(page)
-            Dim wizardPage As ReportData.WizardPageBase = TryCast(page, ReportData.WizardPageBase)
-            If wizardPage IsNot Nothing Then wizardPage.Wizard = Me
         End Sub
 
         ''' <summary>The wizard context of the navigator's task (the pages on WizardContext read and write the task through it).</summary>
@@ -133,6 +131,9 @@ Namespace AppEnvironmentHost
             End If
             _currentIndex = index
             Dim page As WizardFramework.WizardPageBase = _pages(index)
+            ' A page of the other version's wizard reads its task through its wizard (this navigator).
+            Dim wizardPage As ReportData.WizardPageBase = TryCast(page, ReportData.WizardPageBase)
+            If wizardPage IsNot Nothing Then wizardPage.Wizard = Me
             page.Font = _containerPanel.Font
             _containerPanel.Controls.Add(page)
             page.Activate()

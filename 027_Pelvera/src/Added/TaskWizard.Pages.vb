@@ -516,6 +516,16 @@ Namespace App.Credentials
             SetDirty(changed)
         End Sub
 
+        ''' <summary>The task's type, as the navigators hand it (their twin page sets hand it as DisplayText).</summary>
+        Public Property TaskType As String
+            Get
+                Return DisplayText
+            End Get
+            Set(ByVal value As String)
+                DisplayText = value
+            End Set
+        End Property
+
     End Class
 
     Partial Class ImportSourcePage2

@@ -14,14 +14,14 @@ Public Class DynamicTaskPage
     Private _filterPage As AdvancedFilterPage
     Private _settingsPage As SettingsPage
     Private _resultPage As ResultPage
-    Private _excelMetadataPage As ExcelMetadataPage
+    ' [waits on an App/Filters page, not built yet] Private _excelMetadataPage As ExcelMetadataPage
 
     Friend Sub New(ByVal settings As ImportModel.ContentSource)
         _taskSettings = settings
     End Sub
 
     Public Overrides Sub Initialize()
-        _excelMetadataPage = New ExcelMetadataPage(False, TaskWizard.UiText.flp())
+        ' [waits on an App/Filters page, not built yet] _excelMetadataPage = New ExcelMetadataPage(False, TaskWizard.UiText.flp())
         _filterPage = New AdvancedFilterPage()
         _settingsPage = New SettingsPage(_taskSettings)
         _resultPage = New ResultPage(_taskSettings)
@@ -36,29 +36,29 @@ Public Class DynamicTaskPage
         If taskType = TaskWizard.UiText.eyh() Then
             _taskPage = New TaskPage(True, False)
             AddPage(_taskPage)
-            AddPage(New ColumnMappingPage(_taskSettings, False))
+            ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, False))
             AddPage(_resultPage)
             AddPage(_filterPage)
             AddPage(_settingsPage)
-            AddPage(New ActivityLogPage())
+            ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
         ElseIf taskType = TaskWizard.UiText.eyj() Then
             _taskPage = New TaskPage(True, False)
             AddPage(_taskPage)
-            AddPage(New ColumnMappingPage(_taskSettings, False))
+            ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, False))
             AddPage(_resultPage)
             AddPage(_filterPage)
             AddPage(_settingsPage)
-            AddPage(New ActivityLogPage())
+            ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
         ElseIf taskType = TaskWizard.UiText.dch() Then
             ' This type gets TaskPage(True, True) and migration options in place of the result
             ' page; the two branches above build the same sequence.
             _taskPage = New TaskPage(True, True)
             AddPage(_taskPage)
-            AddPage(New ColumnMappingPage(_taskSettings, False))
+            ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, False))
             AddPage(New MigrationOptionsPage(_taskSettings))
             AddPage(_filterPage)
             AddPage(_settingsPage)
-            AddPage(New ActivityLogPage())
+            ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
         End If
     End Sub
 
@@ -68,8 +68,8 @@ Public Class DynamicTaskPage
         If TypeOf page Is TaskPage Then
             Me._filterPage.Dirty(True)
             Me._settingsPage.Dirty(True)
-        ElseIf TypeOf page Is ColumnMappingPage Then
-            Me._resultPage.Dirty(True)
+        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ColumnMappingPage Then
+            ' [waits on an App/Filters page, not built yet] Me._resultPage.Dirty(True)
         End If
     End Sub
 

@@ -7,13 +7,13 @@ Namespace TaskWizard2
 ''' </summary>
 Friend Class MainTaskPage
     Inherits AppEnvironmentHost.IWizardPageNavigator
-    Implements ImportModel.ITaskSettingsOwner, ActivityExport.IImportView
+    Implements ImportModel.ITaskSettingsOwner' [waits on an App/Filters page, not built yet] , ActivityExport.IImportView
 
     Private _taskSettings As ImportModel.ContentSource
     Private _taskPage As TaskPage
     Private _filterPage As AdvancedFilterPage
     Private _resultPage As ResultPage
-    Private _moveFilesPage As MoveFilesPage
+    ' [waits on an App/Filters page, not built yet] Private _moveFilesPage As MoveFilesPage
     Private _settingsPage As SettingsPage
 
     Public Sub New(ByVal settings As ImportModel.ContentSource)
@@ -22,21 +22,21 @@ Friend Class MainTaskPage
 
     Public Overrides Sub Initialize()
         _filterPage = New AdvancedFilterPage()
-        _moveFilesPage = New MoveFilesPage()
+        ' [waits on an App/Filters page, not built yet] _moveFilesPage = New MoveFilesPage()
         _settingsPage = New SettingsPage(_taskSettings)
         _taskPage = New TaskPage(False, False)
         _resultPage = New ResultPage(_taskSettings)
 
         AddPage(New IntroPage())
-        AddPage(New WebProfilePage())
-        AddPage(_moveFilesPage)
+        ' [waits on an App/Filters page, not built yet] AddPage(New WebProfilePage())
+        ' [waits on an App/Filters page, not built yet] AddPage(_moveFilesPage)
         AddPage(_taskPage)
-        AddPage(New ColumnMappingPage(_taskSettings, False))
+        ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, False))
         AddPage(_resultPage)
         AddPage(New FileOptionsPage(_taskSettings))
         AddPage(_filterPage)
         AddPage(_settingsPage)
-        AddPage(New ActivityLogPage())
+        ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
     End Sub
 
     ''' <summary>
@@ -48,11 +48,11 @@ Friend Class MainTaskPage
 
         If TypeOf page Is TaskPage Then
             Me._filterPage.Dirty(True)
-        ElseIf TypeOf page Is ColumnMappingPage Then
-            Me._resultPage.Dirty(True)
-        ElseIf TypeOf page Is WebProfilePage Then
-            Me._moveFilesPage.Dirty(True)
-            Me._settingsPage.Dirty(True)
+        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ColumnMappingPage Then
+            ' [waits on an App/Filters page, not built yet] Me._resultPage.Dirty(True)
+        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is WebProfilePage Then
+            ' [waits on an App/Filters page, not built yet] Me._moveFilesPage.Dirty(True)
+            ' [waits on an App/Filters page, not built yet] Me._settingsPage.Dirty(True)
         End If
     End Sub
 
@@ -68,6 +68,6 @@ Friend Class MainTaskPage
         End Set
     End Property
 
-    Public Property Web As SiteDataResult Implements ActivityExport.IImportView.Web
+    ' [waits on an App/Filters page, not built yet] Public Property Web As SiteDataResult Implements ActivityExport.IImportView.Web
 End Class
 End Namespace

@@ -13,31 +13,31 @@ Friend Class ServerTaskPage
     Private _filterPage As AdvancedFilterPage
     Private _settingsPage As SettingsPage
     Private _resultPage As ResultPage
-    Private _excelMetadataPage As ExcelMetadataPage
-    Private _columnMappingPage As ColumnMappingPage
+    ' [waits on an App/Filters page, not built yet] Private _excelMetadataPage As ExcelMetadataPage
+    ' [waits on an App/Filters page, not built yet] Private _columnMappingPage As ColumnMappingPage
 
     Friend Sub New(ByVal settings As ImportModel.ContentSource)
         _taskSettings = settings
     End Sub
 
     Public Overrides Sub Initialize()
-        _excelMetadataPage = New ExcelMetadataPage(False, TaskWizard.UiText.flp())
+        ' [waits on an App/Filters page, not built yet] _excelMetadataPage = New ExcelMetadataPage(False, TaskWizard.UiText.flp())
         _filterPage = New AdvancedFilterPage()
         _settingsPage = New SettingsPage(_taskSettings)
         _taskPage = New TaskPage(True, False)
-        _columnMappingPage = New ColumnMappingPage(_taskSettings, False)
+        ' [waits on an App/Filters page, not built yet] _columnMappingPage = New ColumnMappingPage(_taskSettings, False)
         _resultPage = New ResultPage(_taskSettings)
 
         AddPage(New DescriptionForm())
-        AddPage(_excelMetadataPage)
+        ' [waits on an App/Filters page, not built yet] AddPage(_excelMetadataPage)
         AddPage(_taskPage)
-        AddPage(_columnMappingPage)
+        ' [waits on an App/Filters page, not built yet] AddPage(_columnMappingPage)
         AddPage(_resultPage)
         AddPage(New ConfirmPage(_taskSettings))
         AddPage(New FileOptionsPage(_taskSettings))
         AddPage(_filterPage)
         AddPage(_settingsPage)
-        AddPage(New ActivityLogPage())
+        ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
     End Sub
 
     Public Overrides Sub SetDirty(ByVal page As WizardFramework.WizardPageBase)
@@ -46,11 +46,11 @@ Friend Class ServerTaskPage
         If TypeOf page Is TaskPage Then
             Me._filterPage.Dirty(True)
             Me._settingsPage.Dirty(True)
-        ElseIf TypeOf page Is ColumnMappingPage Then
-            Me._resultPage.Dirty(True)
-        ElseIf TypeOf page Is ExcelMetadataPage Then
-            Me._settingsPage.Dirty(True)
-            Me._taskPage.Dirty(True)
+        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ColumnMappingPage Then
+            ' [waits on an App/Filters page, not built yet] Me._resultPage.Dirty(True)
+        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ExcelMetadataPage Then
+            ' [waits on an App/Filters page, not built yet] Me._settingsPage.Dirty(True)
+            ' [waits on an App/Filters page, not built yet] Me._taskPage.Dirty(True)
         Else
             ' Any other page, including the confirm, options, filter and settings pages, marks the
             ' task page dirty.

@@ -25,11 +25,11 @@ Friend Class SimpleTaskPage
 
         AddPage(New DescriptionDialog())
         AddPage(_taskPage)
-        AddPage(New ColumnMappingPage(_taskSettings, True))
+        ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, True))
         AddPage(New MigrationOptionsPage(_taskSettings))
         AddPage(_filterPage)
         AddPage(_settingsPage)
-        AddPage(New ActivityLogPage())
+        ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
     End Sub
 
     Public Overrides Sub SetDirty(ByVal page As WizardFramework.WizardPageBase)
