@@ -1,4 +1,5 @@
 Imports Pelvera.Dockit.Importing.Model
+Imports Pelvera.Dockit
 Imports Pelvera.Windows.Application.Logging
 
 ''' <summary>
@@ -150,6 +151,36 @@ Public Class ImportTaskWizardTests
         Dim saved As New ImportModel.ContentSource("Invoices", SimpleTaskType)
         Assert.Equal(FillInFieldAppendType.AlwaysAddNewValues, saved.Metadata.FillInFieldAppendType)
         Assert.Equal(_metadataFile.ToLower(), saved.MetadataFileName)
+    End Sub
+
+    <Fact>
+    Public Sub EditedTaskSavesThePermissionOptionsOfItsResultPage()
+        ' The server task's navigator (ServerTaskPage) shows the permissions page (ResultPage); it is enabled for a task
+        ' with a permissions template.
+        Const ServerTaskType As String = "SourceADMutiple"
+        Dim task As New ImportModel.ContentSource(String.Empty, ServerTaskType)
+        task.TaskName = "Contracts"
+        task.MetadataFileName = _metadataFile.ToLower()
+        task.PermissionsMappingOptions.PermissionsTemplateName = "Default"
+        task.Save()
+        Dim configurator As New TaskWizard.TaskConfigurator With {.TaskName = "Contracts", .TaskType = ServerTaskType, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+
+        Dim result As DialogResult = DriveWizard(configurator,
+            Sub(page)
+                If page.GetType().Name = "PermissionsPage" Then
+                    CType(Find(page, "dt"), RadioButton).Checked = True
+                    CType(Find(page, "rbGrantPermissionYes"), RadioButton).Checked = True
+                    CType(Find(page, "rbExistingPermssionsReplace"), RadioButton).Checked = True
+                End If
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Contains("PermissionsPage", pages)
+        Dim saved As PermissionsMappingOptions = New ImportModel.ContentSource("Contracts", ServerTaskType).PermissionsMappingOptions
+        Assert.Equal(NTFSMappingOptions.MigrateNTFSPermissionFromSourceToDestinationRootFolder, saved.NTFSPermissionsMappingOptions)
+        Assert.Equal(GrantPermissionsOption.GrantPermissionsToSourceUsers, saved.GrantUserPermissions)
+        Assert.Equal(PermissionsExistingOptions.ReplaceExistingPermissionsWithSource, saved.PermissionsExistingOptions)
     End Sub
 
 End Class

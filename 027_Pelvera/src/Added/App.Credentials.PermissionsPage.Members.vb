@@ -2,8 +2,9 @@
 ' holds, joined line by line as its built twin PermissionOptionsPage reads the same options (010's permission option
 ' values; the new names are 010 enum aliases next to the twin's):
 ' - WizardContext.getMigrationInfo(): the wizard's permission choices (the options the twin reads from the task's
-'   PermissionsMappingOptions; the context holds no task, so it keeps them itself); getWeb = the target web (the page is
-'   disabled without one, as the twin is without a permissions template); getSharePermissionTypeText = the chosen profile;
+'   PermissionsMappingOptions: a task's context - the task wizard hands the page its task - reads and writes them there,
+'   any other context keeps them itself); getWeb = the permissions template (the page is disabled without one, as the
+'   twin is); getSharePermissionTypeText = the chosen profile;
 ' - ProfileStore.GetSharePermissionData = the stored profiles (the twin's list, 016's ProfileManagerBase.GetProfiles);
 ' - GridPaintSuspender.SetThreadExecutionStateEx = the painting lock (020's GridView); LogManager.GetDefaultLogUtility =
 '   the error log; the page's MigrationPageChanged (SetDirty).
@@ -13,12 +14,15 @@ Namespace SourceModels
         Private _migrationInfo As MigrationInfo
 
         Public Function getMigrationInfo() As MigrationInfo
-            If _migrationInfo Is Nothing Then _migrationInfo = New MigrationInfo()
+            If _migrationInfo Is Nothing Then _migrationInfo = New MigrationInfo(If(Task Is Nothing, Nothing, Task.PermissionsMappingOptions))
             Return _migrationInfo
         End Function
     End Class
 
+    ''' <summary>The wizard's permission choices: a task's PermissionsMappingOptions when the context is a task's (the
+    ''' task wizard's ResultPage), else kept here.</summary>
     Public Class MigrationInfo
+        Private ReadOnly _options As Pelvera.Dockit.Importing.Model.PermissionsMappingOptions
         Private _web As String = String.Empty
         Private _grant As Pelvera.Dockit.GrantPermissionsOption
         Private _existing As Pelvera.Dockit.PermissionsExistingOptions
@@ -27,60 +31,76 @@ Namespace SourceModels
         Private _share As Pelvera.Dockit.SharePermissionsOptions
         Private _sharePermissionTypeText As String = String.Empty
 
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal options As Pelvera.Dockit.Importing.Model.PermissionsMappingOptions)
+            _options = options
+        End Sub
+
+        ''' <summary>The permissions template (the page is enabled with one, as its twin is).</summary>
         Public Function getWeb() As String
+            If _options IsNot Nothing Then Return If(_options.PermissionsTemplateName, String.Empty)
             Return _web
         End Function
 
         Public Sub setWeb(ByVal value As String)
-            _web = value
+            If _options IsNot Nothing Then _options.PermissionsTemplateName = value Else _web = value
         End Sub
 
         Public Function getGrantPermissionOption() As Pelvera.Dockit.GrantPermissionsOption
+            If _options IsNot Nothing Then Return _options.GrantUserPermissions
             Return _grant
         End Function
 
         Public Sub setGrantPermissionOption(ByVal value As Pelvera.Dockit.GrantPermissionsOption)
-            _grant = value
+            If _options IsNot Nothing Then _options.GrantUserPermissions = value Else _grant = value
         End Sub
 
         Public Function getExistingPermissionsOption() As Pelvera.Dockit.PermissionsExistingOptions
+            If _options IsNot Nothing Then Return _options.PermissionsExistingOptions
             Return _existing
         End Function
 
         Public Sub setExistingPermissionsOption(ByVal value As Pelvera.Dockit.PermissionsExistingOptions)
-            _existing = value
+            If _options IsNot Nothing Then _options.PermissionsExistingOptions = value Else _existing = value
         End Sub
 
         Public Function getNTFSMappingOption() As Pelvera.Dockit.NTFSMappingOptions
+            If _options IsNot Nothing Then Return _options.NTFSPermissionsMappingOptions
             Return _ntfs
         End Function
 
         Public Sub setNTFSMappingOption(ByVal value As Pelvera.Dockit.NTFSMappingOptions)
-            _ntfs = value
+            If _options IsNot Nothing Then _options.NTFSPermissionsMappingOptions = value Else _ntfs = value
         End Sub
 
         Public Function getAssignmentOption() As Pelvera.Dockit.AssignmentOption
+            If _options IsNot Nothing Then Return _options.AssignmentOption
             Return _assignment
         End Function
 
         Public Sub setAssignmentOption(ByVal value As Pelvera.Dockit.AssignmentOption)
-            _assignment = value
+            If _options IsNot Nothing Then _options.AssignmentOption = value Else _assignment = value
         End Sub
 
         Public Function getSharePermissionsOption() As Pelvera.Dockit.SharePermissionsOptions
+            If _options IsNot Nothing Then Return _options.SharePermissionsOptions
             Return _share
         End Function
 
         Public Sub setSharePermissionsOption(ByVal value As Pelvera.Dockit.SharePermissionsOptions)
-            _share = value
+            If _options IsNot Nothing Then _options.SharePermissionsOptions = value Else _share = value
         End Sub
 
+        ''' <summary>The chosen share permission profile.</summary>
         Public Function getSharePermissionTypeText() As String
+            If _options IsNot Nothing Then Return If(_options.Profile, String.Empty)
             Return _sharePermissionTypeText
         End Function
 
         Public Sub setSharePermissionTypeText(ByVal value As String)
-            _sharePermissionTypeText = value
+            If _options IsNot Nothing Then _options.Profile = value Else _sharePermissionTypeText = value
         End Sub
     End Class
 
