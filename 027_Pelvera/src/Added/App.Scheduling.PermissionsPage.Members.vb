@@ -27,7 +27,7 @@ End Namespace
 
 Namespace Contracts
 
-    Public NotInheritable Class AccountValidator
+    Partial Public NotInheritable Class AccountValidator
         Private Sub New()
         End Sub
 

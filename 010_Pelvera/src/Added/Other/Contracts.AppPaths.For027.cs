@@ -2,7 +2,7 @@
 // task manager's categories file (016's Pelvera.DMS.TaskManager.CategoryFilePath).
 namespace Contracts
 {
-    public static partial class AppPaths
+    public partial class AppPaths
     {
         public static string __ne67bd8d3412cf0657045c596()
         {

@@ -2,7 +2,7 @@
 // not moved: the task manager's backup folder, where its twin PostMigrationSettingsPage points the move then.
 namespace Contracts
 {
-    public static partial class AppPaths
+    public partial class AppPaths
     {
         public static string DefaultTargetLocation()
         {

@@ -35,7 +35,7 @@ namespace Contracts
     }
 
     /// <summary>The default of a move rule's path and name: empty, as the model's SourceMoveItem.TargetLocation.</summary>
-    public static partial class AppPaths
+    public partial class AppPaths
     {
         public static string __nd5cd44803e992bab0b06305a()
         {

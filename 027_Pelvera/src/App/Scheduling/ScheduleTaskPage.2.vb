@@ -14,8 +14,6 @@ Partial Friend Class ScheduleTaskPage
 	Implements Pelvera.Windows.Application.UI.IWizardViewTransition
 
 	Private strTempTaskName As String = ""
-	Private Property PasswordTextBox As TextBox
-	Private Property SchedulePasswordTextBox As TextBox
 
 	''' <summary>
 	''' Constructs a new <c>ScheduleTaskPage</c> object based on given view name.

@@ -6,8 +6,6 @@ Namespace App.Scheduling
 Partial Class ScheduleTaskPage
 	Inherits Pelvera.Windows.Application.UI.FormView
 
-    Private Property PasswordTextBox As System.Windows.Forms.TextBox
-    Private Property SchedulePasswordTextBox As System.Windows.Forms.TextBox
 
     ' Methods
     Private Sub SelectColorByName(ByVal ColorName As String)

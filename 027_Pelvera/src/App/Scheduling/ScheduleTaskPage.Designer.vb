@@ -4,14 +4,14 @@ Partial Friend Class ScheduleTaskPage
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me._components = New System.ComponentModel.Container
+        Me.components = New System.ComponentModel.Container
         Me.lblExportTaskName = New System.Windows.Forms.Label
         Me.txtExportTaskName = New System.Windows.Forms.TextBox
         Me.optCreateSchedule = New System.Windows.Forms.RadioButton
         Me.optRunNow = New System.Windows.Forms.RadioButton
         Me.optRunLater = New System.Windows.Forms.RadioButton
         Me.TaskOptionBox = New System.Windows.Forms.GroupBox
-        Me.BaloonTip = New System.Windows.Forms.ToolTip(Me._components)
+        Me.BaloonTip = New System.Windows.Forms.ToolTip(Me.components)
         Me.SchedulePanel = New System.Windows.Forms.Panel
         Me.Panel2 = New System.Windows.Forms.Panel
         Me.ScheduleSettingsBox = New System.Windows.Forms.GroupBox

@@ -54,6 +54,16 @@ Namespace Pelvera.Windows.Application.Schedule
         ' The same run types under the names of the list updater's export task page (022 AllListUpdatingWizard/ExportTaskSettingsView).
         MonthDayOfWeek = RunMonthlyDayOfWeek
         OnIdle = RunOnIdle
+        ' The same run types under the names of the importer's other-version schedule page (027 App/Scheduling/ScheduleTaskPage).
+        MonthDay = RunMonthly
+        MonthWeekDay = RunMonthlyDayOfWeek
+        RunOnlyOnce = RunOnce
+        OnStartUp = RunAtStartup
+        OnLogOn = RunAtLogon
+        RunMonthWeekPart = RunMonthlyDayOfWeek
+        RunOnSystemStartup = RunAtStartup
+        RunOnLogon = RunAtLogon
+        RunWhenIdle = RunOnIdle
     End Enum
 
 End Namespace

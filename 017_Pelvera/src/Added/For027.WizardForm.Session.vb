@@ -1,0 +1,19 @@
+Namespace Pelvera.Windows.Application.UI
+
+    ''' <summary>
+    ''' 027's App/Scheduling views read the wizard's session from the form that shows them (its ISNewTask), and
+    ''' ScheduleTaskPage asks whether its form is a wizard (IsLastViewInTree: Finish is offered on every page
+    ''' outside the wizard, as IsWizardMode tells). The session is the task wizard's (020's DocumentTools.ITaskWizard,
+    ''' which this layer does not see), so it is kept untyped.
+    ''' </summary>
+    Partial Public Class WizardForm
+
+        Public Property WizardBaseObject As Object
+
+        Public Shared Function IsLastViewInTree(ByVal form As System.Windows.Forms.Form) As Boolean
+            Return IsWizardMode(form)
+        End Function
+
+    End Class
+
+End Namespace
