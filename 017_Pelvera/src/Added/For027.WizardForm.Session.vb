@@ -1,14 +1,20 @@
 Namespace Pelvera.Windows.Application.UI
 
     ''' <summary>
-    ''' 027's App/Scheduling views read the wizard's session from the form that shows them (its ISNewTask), and
-    ''' ScheduleTaskPage asks whether its form is a wizard (IsLastViewInTree: Finish is offered on every page
-    ''' outside the wizard, as IsWizardMode tells). The session is the task wizard's (020's DocumentTools.ITaskWizard,
-    ''' which this layer does not see), so it is kept untyped.
+    ''' 027's App/Scheduling views read the wizard's session from the form that shows them (its ISNewTask): IsNewTask
+    ''' tells whether the wizard shown in the form creates a new task (any other form creates none); ScheduleTaskPage asks
+    ''' whether its form is a wizard (IsLastViewInTree: Finish is offered on every page outside the wizard, as
+    ''' IsWizardMode tells). The session is the task wizard's (020's DocumentTools.ITaskWizard, which this layer does not
+    ''' see), so it is kept untyped.
     ''' </summary>
     Partial Public Class WizardForm
 
         Public Property WizardBaseObject As Object
+
+        Public Shared Function IsNewTask(ByVal form As System.Windows.Forms.Form) As Boolean
+            Dim wizard As WizardForm = TryCast(form, WizardForm)
+            Return wizard IsNot Nothing AndAlso wizard.WizardBaseObject IsNot Nothing AndAlso CBool(wizard.WizardBaseObject.ISNewTask)
+        End Function
 
         Public Shared Function IsLastViewInTree(ByVal form As System.Windows.Forms.Form) As Boolean
             Return IsWizardMode(form)

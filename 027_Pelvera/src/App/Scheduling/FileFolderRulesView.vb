@@ -1,7 +1,7 @@
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.DocKIT
 Imports System.ComponentModel
-Imports ActivityDialogs.RuleItem
+Imports RuleItem = Pelvera.Dockit.UIManagement.Dialogs.RuleInfo
 Imports Pelvera.DocKIT.AllList
 Imports Pelvera.DocKIT.AllList.Updating.Tasks
 Imports Pelvera.SharePoint.Remoting
@@ -36,7 +36,7 @@ Public Class FileFolderRulesView
         Get
             ' Finish is offered on the last page, or on any page when the wizard is editing an
             ' existing task rather than creating one.
-            Return (Me.Navigator.NextViewName = String.Empty) Or Not TaskWizard.WizardForm.IsNewTask(Me.ParentForm)
+            Return (Me.Navigator.NextViewName = String.Empty) Or Not WizardForm.IsNewTask(Me.ParentForm)
         End Get
     End Property
     Public ReadOnly Property SupportsNext() As Boolean Implements Pelvera.Windows.Application.UI.IWizardViewTransition.SupportsNext
@@ -140,12 +140,12 @@ Public Class FileFolderRulesView
             ' When not every condition has to be satisfied, a placeholder row goes first. The
             ' DrawItem handlers look for it at index 0.
             If Me.SourceContainer.GetImportIfSatisfied() = False Then
-                Me.FolderRuleListBox.Items.Add(New ActivityDialogs.RuleItem(ResourceBundle.TaskSettingApplyOnAllCondition, ResourceBundle.TaskSettingApplyOnAllCondition))
+                Me.FolderRuleListBox.Items.Add(New RuleItem(ResourceBundle.TaskSettingApplyOnAllCondition, ResourceBundle.TaskSettingApplyOnAllCondition))
             End If
             For Each m_operator As String In operators
                 ' Fields are read by the operator's position, so fields must have at least as many
                 ' entries as operators.
-                Me.FolderRuleListBox.Items.Add(New ActivityDialogs.RuleItem(fields(i), m_operator))
+                Me.FolderRuleListBox.Items.Add(New RuleItem(fields(i), m_operator))
                 i += 1
             Next
         End If
@@ -156,10 +156,10 @@ Public Class FileFolderRulesView
             Me.FileRuleListBox.Items.Clear()
             Dim i As Integer = 0
             If Me.importContainer.GetImportIfSatisfied() = False Then
-                Me.FileRuleListBox.Items.Add(New ActivityDialogs.RuleItem(ResourceBundle.TaskSettingApplyOnAllCondition, ResourceBundle.TaskSettingApplyOnAllCondition))
+                Me.FileRuleListBox.Items.Add(New RuleItem(ResourceBundle.TaskSettingApplyOnAllCondition, ResourceBundle.TaskSettingApplyOnAllCondition))
             End If
             For Each m_operator As String In operators
-                Me.FileRuleListBox.Items.Add(New ActivityDialogs.RuleItem(fields(i), m_operator))
+                Me.FileRuleListBox.Items.Add(New RuleItem(fields(i), m_operator))
                 i += 1
             Next
         End If
@@ -171,10 +171,10 @@ Public Class FileFolderRulesView
     Private Sub FileCondition_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FileCondition.Click
         Dim ocprops As ListBox.ObjectCollection = Me.FileRuleListBox.Items
         ' The dialog gets the live item collection, including any placeholder row.
-        Dim dialog As ActivityDialogs.RuleEditorDialog = New ActivityDialogs.RuleEditorDialog(Me.taskSettings, ocprops, False)
+        Dim dialog As Pelvera.Dockit.UIManagement.Dialogs.ImportConditionDialog = New Pelvera.Dockit.UIManagement.Dialogs.ImportConditionDialog(Me.taskSettings, ocprops, False)
         dialog.ImportIfSatisfied = Me.importContainerIfSTates
         Dim result As DialogResult = dialog.ShowDialog
-        Dim condition As ActivityDialogs.RuleItem
+        Dim condition As RuleItem
         ' On Cancel the list is rebuilt from the container. On OK with null Rules, both the list
         ' and the container are left unchanged.
         If (result = DialogResult.OK) Then
@@ -186,7 +186,7 @@ Public Class FileFolderRulesView
                 Me.importContainer.SetImportIfSatisfied(dialog.ImportIfSatisfied)
                 Me.importContainerIfSTates = dialog.ImportIfSatisfied
                 For Each condition In dialog.Rules
-                    Me.importContainer.GetConditions().Add(condition.Field, condition.ConditionOperator)
+                    Me.importContainer.GetConditions().Add(condition.DisplayRule, condition.InternalRule)
                 Next
                 Me.ShowConditions(Me.importContainer.GetConditions().GetOperators(), Me.importContainer.GetConditions().GetFields())
             End If
@@ -199,12 +199,12 @@ Public Class FileFolderRulesView
 
     Private Sub FolderCondition_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FolderCondition.Click
         Dim ocprops As ListBox.ObjectCollection = Me.FolderRuleListBox.Items
-        Dim dialog As ActivityDialogs.RuleEditorDialog = New ActivityDialogs.RuleEditorDialog(Me.taskSettings, ocprops, True)
+        Dim dialog As Pelvera.Dockit.UIManagement.Dialogs.ImportConditionDialog = New Pelvera.Dockit.UIManagement.Dialogs.ImportConditionDialog(Me.taskSettings, ocprops, True)
         dialog.ImportIfSatisfied = Me.sourceContainerIfStatse
         dialog.ApplyForAll = Me.m_ApplyForAll
         dialog.Level = Me.m_Level
         Dim result As DialogResult = dialog.ShowDialog
-        Dim condition As ActivityDialogs.RuleItem
+        Dim condition As RuleItem
         If (result = DialogResult.OK) Then
             If Not dialog.Rules Is Nothing Then
                 Me.FolderRuleListBox.Items.Clear()
@@ -216,7 +216,7 @@ Public Class FileFolderRulesView
                 ' Unlike the other dialog values, Level reaches the source container only in Save.
                 Me.m_Level = dialog.Level
                 For Each condition In dialog.Rules
-                    Me.SourceContainer.GetConditions().Add(condition.Field, condition.ConditionOperator)
+                    Me.SourceContainer.GetConditions().Add(condition.DisplayRule, condition.InternalRule)
                 Next
 
                 Me.ShowFolderConditions(Me.SourceContainer.GetConditions().GetOperators(), Me.SourceContainer.GetConditions().GetFields())
