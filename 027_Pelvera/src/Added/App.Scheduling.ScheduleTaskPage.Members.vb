@@ -104,22 +104,22 @@ Namespace App2
 
         Public ReadOnly Property SchedulerProfile As SiteAccount
             Get
-                Return New SiteAccount(Site)
+                Return New SiteAccount(Me)
             End Get
         End Property
 
         Public ReadOnly Property Details As SiteAccount
             Get
-                Return New SiteAccount(Site)
+                Return New SiteAccount(Me)
             End Get
         End Property
 
         Public Function GetConnectionSettings() As SiteAccount
-            Return New SiteAccount(Site)
+            Return New SiteAccount(Me)
         End Function
 
         Public Function GetProfile() As SiteAccount
-            Return New SiteAccount(Site)
+            Return New SiteAccount(Me)
         End Function
 
         ''' <summary>The name the page records in the profile history for the task.</summary>
@@ -211,11 +211,13 @@ Namespace App2
     End Class
 
     ''' <summary>The task's site account as the schedule page reads and sets it (010's SiteDetails).</summary>
-    Public Class SiteAccount
+    Partial Public Class SiteAccount
+        Private ReadOnly _task As TaskSettings2
         Private ReadOnly _site As Pelvera.Dockit.Importing.Model.SiteDetails
 
-        Public Sub New(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails)
-            _site = site
+        Public Sub New(ByVal task As TaskSettings2)
+            _task = task
+            _site = task.Site
         End Sub
 
         Public Function GetAuthenticationType() As Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode
@@ -335,13 +337,10 @@ Namespace Contracts
     End Interface
 
     Partial Public NotInheritable Class AccountValidator
-        Private Shared _currentProfileName As String = String.Empty
-        Private Shared _currentPassword As String = String.Empty
-
-        ''' <summary>The profile whose password was set last; SaveProfile stores it.</summary>
+        ''' <summary>The profile whose password was set last (queued by SetPassword); SaveProfile stores it.</summary>
         Public Shared ReadOnly Property CurrentProfileName As String
             Get
-                Return _currentProfileName
+                Return Pelvera.DMS.ProfileManagerBase.LazyUserName
             End Get
         End Property
 
@@ -362,19 +361,19 @@ Namespace Contracts
             Return String.Equals(profileName, Environment.UserDomainName & "\" & Environment.UserName, StringComparison.InvariantCultureIgnoreCase)
         End Function
 
+        ''' <summary>Queues the profile with its password (as the twin TaskSettingsPage: LazyAddProfile).</summary>
         Public Shared Sub SetPassword(ByVal profileName As String, ByVal password As String)
-            _currentProfileName = profileName
-            _currentPassword = password
+            Pelvera.DMS.ProfileManagerBase.LazyAddProfile(profileName, password)
         End Sub
 
+        ''' <summary>Stores the queued profile: added when new, its password updated otherwise.</summary>
         Public Shared Function SaveProfile() As Boolean
-            Return Pelvera.DMS.ProfileManagerBase.AddProfile(_currentProfileName, _currentPassword)
+            Return Pelvera.DMS.ProfileManagerBase.CommitLazyAdd()
         End Function
 
-        ''' <summary>Stores the profile under the account's name with the password typed for it.</summary>
+        ''' <summary>A new password typed for the default profile's account.</summary>
         Public Shared Sub ChangeProfileName(ByVal profileName As String, ByVal password As String)
-            SetPassword(profileName, password)
-            SaveProfile()
+            Pelvera.DMS.ProfileManagerBase.UpdateProfile(profileName, password)
         End Sub
     End Class
 

@@ -8,7 +8,7 @@ Namespace Contracts
     ''' taken with a handle ends with IntPtr.Zero; the Fill sizing that locks the grid ends with the sizing that
     ''' unlocks it.
     ''' </summary>
-    Public NotInheritable Class GridHelper
+    Partial Public NotInheritable Class GridHelper
 
         Private Sub New()
         End Sub

@@ -25,6 +25,7 @@ Namespace Pelvera.Windows.Application.UI
         Parenthesis = FlowerBraces
         ' and its ActivityExport MappingForm the square brackets so.
         Squares = SquareBrackets
+        IncludeAllParentheses = FlowerBraces
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>

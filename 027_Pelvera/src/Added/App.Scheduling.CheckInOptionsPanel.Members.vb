@@ -1,0 +1,81 @@
+' What the other-version check-in options panel (App/Scheduling/CheckInOptionsPanel; the same panel as App/Credentials/
+' DocumentStatusPanel on another model) calls under hashed names and no file holds, joined to 010's task model member for
+' member as its built twin (Wizard/Pages/DocumentStatusPage) reads the same options:
+' - xgHCx = the task's file options (010's FileOptions; EzuPT: wDma / __nfe6220c41a8b9192a20b3e31 = DocumentStatus read /
+'   written); App2.FileSettingsTypes = FileOptions (its nested option enums, which MappingWizard/ReportBuilder reads too);
+' - the lock of the status choice (__nb1107989d6d49927846a8402) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
+'   and b1HBpZ().__n563a59666f82c071646c05a1 = the site account's user (the two macro fields the twin offers);
+' - the panel's own __n7bd23336528e190ce2b46b27 = IsDirty.
+Namespace App.Scheduling
+
+    Partial Class CheckInOptionsPanel
+        Private Sub __n7bd23336528e190ce2b46b27(ByVal value As Boolean)
+            IsDirty = value
+        End Sub
+    End Class
+
+    ''' <summary>The task's file options as the panel reads and writes its document status.</summary>
+    Public Class EzuPT
+        Private ReadOnly _options As Pelvera.Dockit.Importing.Model.FileOptions
+
+        Public Sub New(ByVal options As Pelvera.Dockit.Importing.Model.FileOptions)
+            _options = options
+        End Sub
+
+        Public Function wDma() As Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions
+            Return _options.DocumentStatus
+        End Function
+
+        Public Sub __nfe6220c41a8b9192a20b3e31(ByVal value As Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions)
+            _options.DocumentStatus = value
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace App2
+
+    ''' <summary>010's file options under the other version's name (its nested option enums).</summary>
+    Public Class FileSettingsTypes
+        Inherits Pelvera.Dockit.Importing.Model.FileOptions
+    End Class
+
+    Partial Public Class TaskSettings2
+        Implements Contracts.ITaskNameSource
+
+        Public Function xgHCx() As App.Scheduling.EzuPT
+            Return New App.Scheduling.EzuPT(FileOptions)
+        End Function
+
+        Public Function __nb1107989d6d49927846a8402() As Boolean
+            Return IsTaskReimport
+        End Function
+
+        Public Function PF7lmZ() As String Implements Contracts.ITaskNameSource.PF7lmZ
+            Return TaskName
+        End Function
+
+        Public Function b1HBpZ() As SiteAccount
+            Return New SiteAccount(Me)
+        End Function
+    End Class
+
+    Partial Public Class SiteAccount
+        Public Function __n563a59666f82c071646c05a1() As String
+            Return _site.DomainUserName
+        End Function
+    End Class
+
+End Namespace
+
+Namespace Contracts
+
+    Public Interface ITaskNameSource
+        Function PF7lmZ() As String
+    End Interface
+
+    Partial Public Interface ITaskSettings
+        Inherits ITaskNameSource
+    End Interface
+
+End Namespace
