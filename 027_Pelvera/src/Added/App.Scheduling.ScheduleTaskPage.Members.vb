@@ -9,7 +9,7 @@
 '   export locations) are those of an import task: no export option, no task or list selected;
 ' - Contracts.AccountValidator: the stored profiles (016's ProfileManagerBase), the default profile being the signed-in
 '   Windows account; ColorPalette.GetColors = the categories (016's CategoryManager); HelpDialog = the web SSO dialog the
-'   twin opens from the same link (project alias).
+'   twin opens from the same link (App.Scheduling.HelpDialog, in App.Scheduling.CredentialsView.Members.vb).
 Namespace App.Scheduling
 
     Partial Class ScheduleTaskPage

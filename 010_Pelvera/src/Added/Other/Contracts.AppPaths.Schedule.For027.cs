@@ -36,3 +36,22 @@ namespace Contracts
         }
     }
 }
+
+namespace Contracts
+{
+    /// <summary>What 027's credentials page (App/Scheduling/CredentialsView) asks of AppPaths.</summary>
+    public partial class AppPaths
+    {
+        /// <summary>Splits an account (DOMAIN\user or user@domain) into its user and domain names (016's task manager).</summary>
+        public static bool ParseProfile(string account, ref string userName, ref string domainName)
+        {
+            return Pelvera.DMS.TaskManager.GetUserAndDomainName(account, ref userName, ref domainName);
+        }
+
+        /// <summary>The name the web application check service is reached under (a hidden string: its own name).</summary>
+        public static string SupportingAppString
+        {
+            get { return nameof(SupportingAppString); }
+        }
+    }
+}

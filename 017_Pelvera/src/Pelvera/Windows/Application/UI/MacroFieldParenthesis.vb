@@ -80,6 +80,7 @@ Namespace Pelvera.Windows.Application.UI
         SeparateThread = CreateNewThreadEverytime
         ' 027's App/Scheduling MoveFilesPage and 022's task activity window load their items so (a new thread).
         WorkerThread = CreateNewThreadEverytime
+        Worker = CreateNewThreadEverytime
     End Enum
 
 End Namespace
