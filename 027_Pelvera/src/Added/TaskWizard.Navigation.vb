@@ -55,6 +55,7 @@ Namespace AppEnvironmentHost
 
         Protected Sub AddPage(ByVal page As WizardFramework.WizardPageBase)
             _pages.Add(page)
+            If TypeOf page Is INavigatorPage Then DirectCast(page, INavigatorPage).TaskItem = Me
         End Sub
 
         Public ReadOnly Property PageCount As Integer

@@ -408,7 +408,7 @@ Partial Class ExcelMetadataPage
         Dim ch As String = "yyyyMMddTHHmmss"
         Dim objStreamWriter As System.IO.StreamWriter = Nothing
         Try
-            foldername = IO.Path.Combine(AppEnvironmentHost.CredentialLookup.GetCurrentDirectory(), Date.Now.ToString(ch))
+            foldername = System.IO.Path.Combine(AppEnvironmentHost.CredentialLookup.GetCurrentDirectory(), Date.Now.ToString(ch))
             objStream = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Pelvera.DocKIT.UIManagement.MappingMetadata.csv")
             If objStream IsNot Nothing Then
                 If Not System.IO.Directory.Exists(foldername) Then
@@ -455,7 +455,7 @@ Partial Class ExcelMetadataPage
         Dim readcount As Integer
         Dim writer As System.IO.BinaryWriter = Nothing
         Try
-            foldername = IO.Path.Combine(AppEnvironmentHost.CredentialLookup.GetCurrentDirectory(), Date.Now.ToString(ch))
+            foldername = System.IO.Path.Combine(AppEnvironmentHost.CredentialLookup.GetCurrentDirectory(), Date.Now.ToString(ch))
             objStream = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Pelvera.DocKIT.UIManagement.MappingMetadata.xlsx")
             If objStream IsNot Nothing Then
                 If Not System.IO.Directory.Exists(foldername) Then

@@ -1,0 +1,99 @@
+Imports System.Reflection
+Imports Pelvera.Dockit.Importing.Model
+Imports Pelvera.Windows.Application.Logging
+
+''' <summary>
+''' The new-task wizard's 027 App/Filters pages as the TaskWizard2 navigators add them (AddPage, then the form's page
+''' panel shows the first page; Next checks and writes it back): each job's page writes its choices into the task.
+''' </summary>
+Public Class ImportWizardPagesTests
+    Implements IDisposable
+
+    Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "wizard-pages-" & Guid.NewGuid().ToString("N"))
+
+    ''' <summary>A navigator of the wizard's frame holding the task, as the TaskWizard2 navigators are.</summary>
+    Private NotInheritable Class PageNavigator
+        Inherits AppEnvironmentHost.IWizardPageNavigator
+        Implements ImportModel.ITaskSettingsOwner
+
+        Private ReadOnly _pages As WizardFramework.WizardPageBase()
+
+        Public Sub New(ByVal task As ImportModel.ContentSource, ByVal ParamArray pages As WizardFramework.WizardPageBase())
+            Tasksettings = task
+            _pages = pages
+        End Sub
+
+        Public Overrides Sub Initialize()
+            For Each page As WizardFramework.WizardPageBase In _pages
+                AddPage(page)
+            Next
+        End Sub
+
+        Public Property Tasksettings As ImportModel.ContentSource Implements ImportModel.ITaskSettingsReceiver.Tasksettings
+    End Class
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(_root, "log"))
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(_root, "data"))
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = Path.Combine(_root, "log")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
+        Try
+            Directory.Delete(_root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    Private Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim member As PropertyInfo = owner.GetType().GetProperty(name, flags)
+        If member IsNot Nothing Then Return CType(member.GetValue(owner), T)
+        Return CType(owner.GetType().GetField(name, flags).GetValue(owner), T)
+    End Function
+
+    ''' <summary>Shows the navigator's first page in a form's panel, as TaskWizardForm does.</summary>
+    Private Shared Function ShowWizard(ByVal navigator As AppEnvironmentHost.IWizardPageNavigator) As Form
+        Dim host As New Form()
+        Dim panel As New Panel With {.Dock = DockStyle.Fill}
+        host.Controls.Add(panel)
+        host.Show()
+        navigator.Initialize()
+        navigator.PopulatePageContainerPanelControls(panel)
+        Application.DoEvents()
+        Return host
+    End Function
+
+    ''' <summary>
+    ''' Job 1, a metadata-file task: the metadata page (DynamicTaskPage's first page) reads the task's metadata file,
+    ''' checks it as a run reads it (View enabled), and Next writes the file and the chosen move of it back.
+    ''' </summary>
+    <Fact>
+    Public Sub MetadataFilePageChecksTheFileAndKeepsTheMove()
+        Dim metadataFile As String = Path.Combine(_root, "metadata.csv")
+        File.WriteAllText(metadataFile, "Path,Title" & Environment.NewLine & "C:\docs\a.txt,First" & Environment.NewLine)
+        Dim target As String = Path.Combine(_root, "done")
+        Dim task As New ImportModel.ContentSource("", TaskTypes.MetadataTask)
+        task.MetadataFileName = metadataFile
+
+        Dim page As New App.Filters.ExcelMetadataPage(False, "task")
+        Dim navigator As New PageNavigator(task, page, New App.Filters.SettingsPage(task))
+        Using host As Form = ShowWizard(navigator)
+            Assert.Equal(metadataFile, Field(Of TextBox)(page, "txtFileName").Text)
+            Assert.True(Field(Of Button)(page, "cmdViewExtractedMetadata").Enabled)
+
+            Field(Of RadioButton)(page, "MoveYes").Checked = True
+            Field(Of ComboBox)(page, "cboFileOption").SelectedIndex = 1
+            Field(Of TextBox)(page, "txtTargetLocation").Text = target
+            Assert.True(navigator.Navigate(Pelvera.DocKIT.PageNavigation.Next))
+        End Using
+
+        Dim reader As ImportModel.IPagewiseReader = task
+        Assert.Equal(metadataFile, task.MetadataFileName)
+        Assert.Equal(ImportModel.FileMoveConstants.MoveOptions.MetadataAndSourceFile, reader.MoveOption.MoveFilePost)
+        Assert.Equal(target, reader.MoveOption.TargetLocation)
+    End Sub
+
+End Class
