@@ -105,7 +105,9 @@ namespace Pelvera.DocKIT.Controls
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
         // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
         Overwrite,
-        Preserve
+        Preserve,
+        // 027's wizard mapping page (App/Filters/ColumnMappingPage) names the comment from a file property so.
+        AlternateProperty = FromCustomProperty
     }
     
     public enum ContentApprovalStatusOptions
@@ -136,7 +138,9 @@ namespace Pelvera.DocKIT.Controls
     public enum ContentTypeOptions { UseDefault, Specified, FromCustomProperty, FromMetadata, Usefunction,
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
         // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
-        Overwrite, Preserve }
+        Overwrite, Preserve,
+        // 027's wizard mapping page (App/Filters/ColumnMappingPage) names the content type from a file property so.
+        AlternateProperty = FromCustomProperty }
     public enum NameOptions
     {
         UseDefault,
@@ -149,7 +153,9 @@ namespace Pelvera.DocKIT.Controls
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
         // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
         Overwrite,
-        Preserve
+        Preserve,
+        // 027's wizard mapping page (App/Filters/ColumnMappingPage) names the name from metadata so.
+        Metadata = FromMetadata
     }
 
     /// <summary>

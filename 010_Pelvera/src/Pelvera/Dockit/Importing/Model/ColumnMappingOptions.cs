@@ -4,6 +4,9 @@ namespace Pelvera.Dockit.Importing.Model
 	{
 		UseDefault,
 		UseMappingTemplate,
-		ImportWithoutMapping
+		ImportWithoutMapping,
+		// 027's wizard mapping page (App/Filters/ColumnMappingPage): the default template, or another named one.
+		ColumnMapping = UseDefault,
+		AlternateProperty = UseMappingTemplate
 	}
 }

@@ -6,6 +6,9 @@ namespace Pelvera.Dockit.Importing.Model
 		ImportAll,
 		ImportSelected,
 		IgnoreSelected,
-		DoNotSetMetadataValues
+		DoNotSetMetadataValues,
+		// 027's wizard mapping page (App/Filters/ColumnMappingPage): import the metadata or not.
+		Yes = ImportAll,
+		No = DoNotImport
 	}
 }
