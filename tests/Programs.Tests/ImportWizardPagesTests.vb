@@ -54,9 +54,27 @@ Public Class ImportWizardPagesTests
         Return CType(owner.GetType().GetField(name, flags).GetValue(owner), T)
     End Function
 
-    ''' <summary>Shows the navigator's first page in a form's panel, as TaskWizardForm does.</summary>
-    Private Shared Function ShowWizard(ByVal navigator As AppEnvironmentHost.IWizardPageNavigator) As Form
-        Dim host As New Form()
+    ''' <summary>The wizard's form: it holds the task the pages edit, as TaskWizardForm does.</summary>
+    Private NotInheritable Class WizardHost
+        Inherits Form
+        Implements ImportModel.TaskManagementMainForm
+
+        Private ReadOnly _task As ImportModel.ContentSource
+
+        Public Sub New(ByVal task As ImportModel.ContentSource)
+            _task = task
+        End Sub
+
+        Public ReadOnly Property Tasksettings As ImportModel.ContentSource Implements ImportModel.TaskManagementMainForm.Tasksettings
+            Get
+                Return _task
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>Shows the navigator's first page in the wizard form's panel, as TaskWizardForm does.</summary>
+    Private Shared Function ShowWizard(ByVal navigator As PageNavigator) As Form
+        Dim host As New WizardHost(navigator.Tasksettings)
         Dim panel As New Panel With {.Dock = DockStyle.Fill}
         host.Controls.Add(panel)
         host.Show()
@@ -94,6 +112,33 @@ Public Class ImportWizardPagesTests
         Assert.Equal(metadataFile, task.MetadataFileName)
         Assert.Equal(ImportModel.FileMoveConstants.MoveOptions.MetadataAndSourceFile, reader.MoveOption.MoveFilePost)
         Assert.Equal(target, reader.MoveOption.TargetLocation)
+    End Sub
+
+    ''' <summary>
+    ''' Job 6, filters and rules: the rule page (all four navigators add it) lists the task's file rule and, with
+    ''' "don't apply" chosen, Next leaves the task's file and folder rules unapplied.
+    ''' </summary>
+    <Fact>
+    Public Sub RulePageListsTheRulesAndKeepsTheChoice()
+        Dim task As New ImportModel.ContentSource("", TaskTypes.MigrationTask)
+        task.Rule.Rules.AddRule("Name contains report", "Name LIKE '%report%'")
+        task.Rule.ApplyImportCondition = True
+        task.FolderRule.ApplyImportCondition = True
+
+        Dim page As New App.Filters.AdvancedFilterPage()
+        Dim navigator As New PageNavigator(task, page, New App.Filters.SettingsPage(task))
+        Using host As Form = ShowWizard(navigator)
+            Dim fileRules As ListBox = Field(Of ListBox)(page, "FileRuleListBox")
+            Assert.Equal(1, fileRules.Items.Count)
+            Assert.Equal("Name contains report", fileRules.Items(0).ToString())
+            Assert.True(Field(Of RadioButton)(page, "ApplyRadioButton").Checked)
+            Field(Of RadioButton)(page, "DontApplyRadioButton").Checked = True
+            Assert.True(navigator.Navigate(Pelvera.DocKIT.PageNavigation.Next))
+        End Using
+
+        Assert.False(task.Rule.ApplyImportCondition)
+        Assert.False(task.FolderRule.ApplyImportCondition)
+        Assert.Equal("Name LIKE '%report%'", task.Rule.Rules.Rules()(0))
     End Sub
 
 End Class
