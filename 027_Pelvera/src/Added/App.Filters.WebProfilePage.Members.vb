@@ -8,14 +8,56 @@
 '   ClaimsBasedAuthenticationCreated has no column in 010 (kept with the task object while it is open);
 ' - ImportModel.ImportTaskWizard = the navigator holding the task (ITaskSettingsOwner inherits it); the page's Wizard =
 '   the navigator that added it (INavigatorPage);
-' - SiteServices.SiteDataResult = the connected destination web (the web SelectItemsDialog, ImportForm's twin, keeps as
-'   Pelvera.Dockit.Web), RelativeURL = its URL; SharePointConnection2.GetTargetWebURLDescription = Connect (a site that
-'   can't be reached: SiteServices.VerificationException); ActivityExport.IImportView = the holder of that web (the
-'   navigator MainTaskPage, ImportForm);
+' - SiteServices.SiteDataResult = the connected destination web as ImportForm names it (its hashed SiteDataResult over
+'   Pelvera.Dockit.Web, which ActivityExport.IImportView's Web holds), RelativeURL = its URL;
+'   SharePointConnection2.GetTargetWebURLDescription = Connect (a site that can't be reached:
+'   SiteServices.VerificationException);
 ' - ProfileHelper ProfileExist/SetPassword/CreateProfile/GetCredential/Profiles (016's profile store),
 '   CredentialLookup.ParseUserName/PipeName, ClientIdentity.GetNegotiateAuthenticationProxy (placeholder), the page's
 '   error marks SetHalo/ClearHalo and UserNameChanged, My.Resources.Resource strings (placeholders, their own names).
 ' (The site model, the navigator's and the web's contracts: Added/App.Filters.WebProfilePage.Site.vb.)
+Namespace SiteServices
+
+    ''' <summary>The destination web a connection check reached: the web ImportForm and the navigators hold
+    ''' (ActivityExport.IImportView's Web), with the URL the task keeps.</summary>
+    Public Class SiteDataResult
+        Inherits Global.__n9571a7e38acef1757c493517.SiteDataResult
+
+        Public Sub New(ByVal web As Pelvera.SharePoint.Remoting.SPWeb)
+            MyBase.New(web)
+        End Sub
+
+        Public ReadOnly Property RelativeURL As String
+            Get
+                Return Url
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The site could not be reached or signed in to.</summary>
+    Public Class VerificationException
+        Inherits Exception
+
+        Public Sub New(ByVal message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace SharePointClientHost
+
+    Partial Public Class SharePointConnection2
+        ''' <summary>Connects to the site's web; a site that can't be reached throws VerificationException.</summary>
+        Public Function GetTargetWebURLDescription(ByVal url As String, ByVal fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As SiteServices.SiteDataResult
+            Dim web As Pelvera.SharePoint.Remoting.SPWeb = Connect(url, fileUrl, updater)
+            If web Is Nothing Then Throw New SiteServices.VerificationException(url)
+            Return New SiteServices.SiteDataResult(web)
+        End Function
+    End Class
+
+End Namespace
+
 Namespace App.Filters
 
     Partial Class WebProfilePage

@@ -1,6 +1,6 @@
-' The destination site as the other version's wizard pages and import form call it (App/Filters/WebProfilePage,
-' TaskWizard2/MainTaskPage, SharePointConnection/ImportForm, App/Filters/MoveFilesPage), missing from the first commit
-' and written from those callers; see Added/App.Filters.WebProfilePage.Members.vb for the joins.
+' The destination site and the credential profiles as the other version's destination page (App/Filters/WebProfilePage)
+' calls them, missing from the first commit and written from its calls; see Added/App.Filters.WebProfilePage.Members.vb
+' for the joins (that file, with the page, waits on TaskWizardForm).
 Namespace ImportModel
 
     ''' <summary>The task's destination site under the page's names (010's SiteDetails).</summary>
@@ -104,61 +104,6 @@ Namespace ImportModel
                 Return New WebConnectionProperties(Me)
             End Get
         End Property
-    End Class
-
-End Namespace
-
-Namespace SiteServices
-
-    ''' <summary>The destination web a connection check reached.</summary>
-    Public Class SiteDataResult
-        Inherits Pelvera.Dockit.Web
-        Implements IDisposable
-
-        Public Sub New(ByVal web As Pelvera.SharePoint.Remoting.SPWeb)
-            MyBase.New(web)
-        End Sub
-
-        ''' <summary>The web's URL, as the task keeps it.</summary>
-        Public ReadOnly Property RelativeURL As String
-            Get
-                Return Url
-            End Get
-        End Property
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
-    End Class
-
-    ''' <summary>The site could not be reached or signed in to.</summary>
-    Public Class VerificationException
-        Inherits Exception
-
-        Public Sub New(ByVal message As String)
-            MyBase.New(message)
-        End Sub
-    End Class
-
-End Namespace
-
-Namespace ActivityExport
-
-    ''' <summary>The holder of the destination web the wizard connected (its navigator, the import form).</summary>
-    Public Interface IImportView
-        Property Web As SiteServices.SiteDataResult
-    End Interface
-
-End Namespace
-
-Namespace SharePointClientHost
-
-    Partial Public Class SharePointConnection2
-        ''' <summary>Connects to the site's web; a site that can't be reached throws VerificationException.</summary>
-        Public Function GetTargetWebURLDescription(ByVal url As String, ByVal fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As SiteServices.SiteDataResult
-            Dim web As Pelvera.SharePoint.Remoting.SPWeb = Connect(url, fileUrl, updater)
-            If web Is Nothing Then Throw New SiteServices.VerificationException(url)
-            Return New SiteServices.SiteDataResult(web)
-        End Function
     End Class
 
 End Namespace
