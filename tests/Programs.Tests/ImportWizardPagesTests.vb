@@ -115,6 +115,27 @@ Public Class ImportWizardPagesTests
     End Sub
 
     ''' <summary>
+    ''' The metadata page with a file that isn't there: the fetch fails, the file box gets the error mark (no message box
+    ''' stops the wizard) and Next stays on the page, leaving the task's file as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub MetadataFilePageRefusesAMissingFile()
+        Dim missing As String = Path.Combine(_root, "gone.csv")
+        Dim task As New ImportModel.ContentSource("", TaskTypes.MetadataTask)
+        task.MetadataFileName = missing
+
+        Dim page As New App.Filters.ExcelMetadataPage(False, "task")
+        Dim navigator As New PageNavigator(task, page, New App.Filters.SettingsPage(task))
+        Using host As Form = ShowWizard(navigator)
+            Assert.False(Field(Of Button)(page, "cmdViewExtractedMetadata").Enabled)
+            Assert.False(navigator.Navigate(Pelvera.DocKIT.PageNavigation.Next))
+            Assert.Same(page, navigator.CurrentPage)
+            Assert.NotEqual("", Field(Of ErrorProvider)(page, "FormViewError").GetError(Field(Of TextBox)(page, "txtFileName")))
+        End Using
+        Assert.Equal(missing, task.MetadataFileName)
+    End Sub
+
+    ''' <summary>
     ''' Job 6, filters and rules: the rule page (all four navigators add it) lists the task's file rule and, with
     ''' "don't apply" chosen, Next leaves the task's file and folder rules unapplied.
     ''' </summary>
