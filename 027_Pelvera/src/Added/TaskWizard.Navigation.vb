@@ -57,6 +57,7 @@ Namespace AppEnvironmentHost
             _pages.Add(page)
             Dim wizardPage As ReportData.WizardPageBase = TryCast(page, ReportData.WizardPageBase)
             If wizardPage IsNot Nothing Then wizardPage.Wizard = Me
+            If TypeOf page Is INavigatorPage Then DirectCast(page, INavigatorPage).TaskItem = Me
         End Sub
 
         ''' <summary>The wizard context of the navigator's task (the pages on WizardContext read and write the task through it).</summary>
