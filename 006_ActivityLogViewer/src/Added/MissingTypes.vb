@@ -104,9 +104,9 @@ Namespace Legacy
 End Namespace
 
 Namespace Loaders
-    ''' <summary>Reads an activity log of the current format.</summary>
+    ''' <summary>Reads an activity log of the current format: 027's viewer ActivityExport.ActivityLogExporter under the name that the window's checks use.</summary>
     Public Class LoaderLogViewer
-        Inherits AppEnvironmentHost.FormBase
+        Inherits ActivityExport.ActivityLogExporter
         Implements Core.ILogViewer
     End Class
 End Namespace
