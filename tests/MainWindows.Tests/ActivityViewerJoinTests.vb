@@ -3,9 +3,10 @@ Imports System.Reflection
 ' The windows of this assembly's tests share one display and one GDI+: they run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Job 4 of the importer UI (issue 17) through the task manager window (006 Tasks.MainForm): viewing a run
-' opens 027's activity-log dialog with 027's viewer (ActivityExport.ActivityLogExporter), whose report page
-' reads the run's activity log.
+' Job 4 of the importer UI (issue 17) through 006's windows: viewing a run opens 027's activity-log dialog with
+' 027's viewers - the task manager (Tasks.MainForm) with ActivityExport.ActivityLogExporter, whose report page reads
+' the run's activity log; the run history window (ActivityLogViewer.ActivityLogViewerForm) with
+' ActivityExport.ActivityLogView, whose first page reports the run's task history.
 Public Class ActivityViewerJoinTests
 
     Public Sub New()
@@ -85,6 +86,92 @@ Public Class ActivityViewerJoinTests
             Assert.EndsWith("Invoices", reportRows(3).Split("|"c)(0))
             Assert.Contains("WithCNLabel3WithCALabel0", reportRows(3))
             Assert.True(canSave)
+        End Using
+    End Sub
+
+    ''' <summary>Runs code on the activity-log dialog once a window's command has shown it modally, then closes it.</summary>
+    Private Shared Sub OnActivityLogDialogShown(ByVal action As Action(Of SharePointConnection.ActivityLogDialog))
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                For Each open As Form In Application.OpenForms
+                    Dim dialog As SharePointConnection.ActivityLogDialog = TryCast(open, SharePointConnection.ActivityLogDialog)
+                    If dialog IsNot Nothing AndAlso dialog.Visible Then
+                        timer.Stop()
+                        Try
+                            ' No window manager under Xvfb activates the dialog: its activation is raised here.
+                            GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, New Object() {EventArgs.Empty})
+                            action(dialog)
+                        Finally
+                            dialog.Close()
+                        End Try
+                        Return
+                    End If
+                Next
+            End Sub
+        timer.Start()
+    End Sub
+
+    Private Shared Function RowTexts(ByVal grid As DataGridView) As List(Of String)
+        Dim texts As New List(Of String)
+        For Each row As DataGridViewRow In grid.Rows
+            If Not row.IsNewRow Then texts.Add(String.Join("|", row.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value))))
+        Next
+        Return texts
+    End Function
+
+    <Fact>
+    Public Sub ViewingARunsHistoryReportsItsTaskHistoryWithTheSelectedLibraries()
+        ' The run's task history as the run leaves it: the task's row and its (here empty) libraries.
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "t27a-history-" & Guid.NewGuid().ToString("N")) & IO.Path.DirectorySeparatorChar
+        IO.Directory.CreateDirectory(folder)
+        Using schedule As New DataSet("History")
+            schedule.Tables.Add("TaskHistoryTableName").Columns.Add("TotalSelectedLibsColumn", GetType(Integer))
+            schedule.Tables(0).Rows.Add(4)
+            schedule.Tables.Add("VersioningHistoryTableName").Columns.Add("UrlColumn")
+            schedule.WriteXml(folder & "TaskScheduleHistoryFileName", XmlWriteMode.WriteSchema)
+        End Using
+        Using libraries As New DataSet("Libraries")
+            libraries.Tables.Add("HistoryTableName").Columns.Add("UrlColumn")
+            libraries.WriteXml(folder & "TaskHistoryDataFileName", XmlWriteMode.WriteSchema)
+        End Using
+
+        Using window As New ActivityLogViewer.ActivityLogViewerForm()
+            Dim handle As IntPtr = window.LogGrid.Handle
+            Dim row As New DataGridViewRow()
+            row.CreateCells(window.LogGrid)
+            row.Cells(window.LogGrid.Columns("TaskNameColumn").Index).Value = "Archive"
+            row.Cells(window.LogGrid.Columns("TaskTypeColumn").Index).Value = "Versioning"
+            row.Cells(window.LogGrid.Columns("StartTimeColumn").Index).Value = "10:00"
+            row.Cells(window.LogGrid.Columns("EndTimeColumn").Index).Value = "10:05"
+            row.Cells(window.LogGrid.Columns("ElapsedTimeColumn").Index).Value = "0:05"
+            row.Cells(window.LogGrid.Columns("RemarksColumn").Index).Value = ""
+            row.Cells(window.LogGrid.Columns("UnlockColumn").Index).Value = True
+            row.Tag = folder
+            window.LogGrid.Rows.Add(row)
+            window.LogGrid.CurrentCell = window.LogGrid.Rows(0).Cells(window.LogGrid.Columns("TaskNameColumn").Index)
+
+            Dim tabs As New List(Of String)
+            Dim report As New List(Of String)
+            OnActivityLogDialogShown(
+                Sub(dialog)
+                    Dim pages As TabControl = CType(dialog.Controls.Find("TaskActivityPageContainer", True)(0), TabControl)
+                    For Each page As TabPage In pages.TabPages
+                        tabs.Add(page.Text)
+                    Next
+                    report.AddRange(RowTexts(CType(CType(pages.TabPages(0).Controls(0), WizardFramework.GridContainer).ContentView, DataGridView)))
+                End Sub)
+
+            ' The window's "view history" button.
+            window.ViewHistoryButton.PerformClick()
+
+            Assert.Equal(5, tabs.Count)
+            Assert.Equal("TaskHistoryTableName", tabs(0))
+            ' The summary above the libraries: header, versioning header, totals; the selected libraries from the task's row.
+            Assert.Equal(15, report.Count)
+            Assert.Equal("SummaryTotalHeader||", report(0))
+            Assert.Equal("TotalLibrariesLabel|0|", report(2))
+            Assert.Equal("SelectedItemsLabel|4|", report(6))
         End Using
     End Sub
 

@@ -89,9 +89,9 @@ Namespace Dialogs
 End Namespace
 
 Namespace Legacy
-    ''' <summary>Reads an activity log of the older format.</summary>
+    ''' <summary>Reads an activity log of the older format: 027's viewer ActivityExport.ActivityLogView under the name that the windows' checks use.</summary>
     Public Class LegacyLogViewer
-        Inherits AppEnvironmentHost.FormBase
+        Inherits ActivityExport.ActivityLogView
         Implements Core.ILogViewer
     End Class
 

@@ -9,6 +9,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 		// The names 027's other-version move dialog (MoveFilesForm) reads the result by: documents moved (the move
 		// completed) or not.
 		DocumentsWereMoved = Complete,
-		NoDocumentsWereMoved = Incomplete
+		NoDocumentsWereMoved = Incomplete,
+		// The names 027's other-version activity viewer (ActivityLogView) reads a run's overall result by.
+		Unknown = NotSpecified,
+		Success = Complete,
+		SuccessWithError = Incomplete,
+		Fail = Terminated
 	}
 }
