@@ -18,14 +18,15 @@ Public Class ActivityViewerJoinTests
     Private Shared Function NewRunFolder() As String
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "t27a-run-" & Guid.NewGuid().ToString("N")) & IO.Path.DirectorySeparatorChar
         IO.Directory.CreateDirectory(folder)
-        Dim entry As Func(Of String, Integer, XElement) =
+        Dim entry As Func(Of String, Object, XElement) =
             Function(name, withCN) New XElement("Task",
                 New XAttribute("TaskNameAttribute", name), New XAttribute("ItemCount1Attribute", 3), New XAttribute("ItemCount2Attribute", 1),
                 New XAttribute("ItemSizeAttribute", 2048), New XAttribute("CreatedItemsAttribute", 2), New XAttribute("UpdatedItemsAttribute", 1),
                 New XAttribute("SourceCount1Attribute", 3), New XAttribute("SourceCount2Attribute", 1), New XAttribute("DestinationCount1Attribute", 3),
                 New XAttribute("DestinationCount2Attribute", 1), New XAttribute("DestinationSizeAttribute", 2048),
                 New XAttribute("WithCNAttribute", withCN), New XAttribute("WithCAAttribute", 0))
-        Dim log As New XElement("ActivityLog", entry("Contracts", 2), New XElement("Note"), entry("Invoices", 3))
+        ' An entry whose count is no number is listed but adds nothing to the totals.
+        Dim log As New XElement("ActivityLog", entry("Contracts", 2), New XElement("Note"), entry("Invoices", 3), entry("Broken", "many"))
         log.Save(folder & "ActivityLogFileName")
         Return folder
     End Function
@@ -79,12 +80,13 @@ Public Class ActivityViewerJoinTests
 
             Assert.Equal(New String() {"ActivityReportMethodName", "SITE_WISE_ACTIVITIES", "VIRTUAL_SERVER_ACTIVITIES"}, tabs.ToArray())
             ' Totals row, blank row, one numbered row per task of the log (the element without a task name is no entry).
-            Assert.Equal(4, reportRows.Count)
+            Assert.Equal(5, reportRows.Count)
             Assert.StartsWith("TotalRowLabel|", reportRows(0))
             Assert.Contains("WithCNLabel5TotalWithCALabel0", reportRows(0))
             Assert.EndsWith("Contracts", reportRows(2).Split("|"c)(0))
             Assert.EndsWith("Invoices", reportRows(3).Split("|"c)(0))
             Assert.Contains("WithCNLabel3WithCALabel0", reportRows(3))
+            Assert.EndsWith("Broken", reportRows(4).Split("|"c)(0))
             Assert.True(canSave)
         End Using
     End Sub
