@@ -46,7 +46,7 @@ Namespace AppEnvironmentHost
         End Function
     End Class
 
-    Public NotInheritable Class GridNativeHelper
+    Partial Public NotInheritable Class GridNativeHelper
         Private Sub New()
         End Sub
 

@@ -1,5 +1,4 @@
 Namespace MappingWizard
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MappingWizardForm
     Inherits System.Windows.Forms.Form
 

@@ -21,7 +21,6 @@ Imports ListingNamespace.Definitions
 
 Namespace MappingWizard
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MappingWizardForm
     Inherits System.Windows.Forms.Form
     Implements MetadataMappingContracts.IMappingGrids, MetadataMappingContracts.IPermissionMapping, MetadataMappingContracts.IApprovalMappingView, MetadataMappingContracts.IColumnMappingHost

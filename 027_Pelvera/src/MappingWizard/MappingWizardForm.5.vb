@@ -6,7 +6,6 @@ Imports Pelvera.Windows.Application.Logging
 
 Namespace MappingWizard
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MappingWizardForm
     Inherits System.Windows.Forms.Form
     Implements MetadataMappingContracts.IMappingGrids, MetadataMappingContracts.IPermissionMapping, MetadataMappingContracts.IApprovalMappingView, MetadataMappingContracts.IColumnMappingHost

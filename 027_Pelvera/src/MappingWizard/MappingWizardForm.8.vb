@@ -3,7 +3,6 @@ Imports Pelvera.Windows.Application.Logging
 Imports TaskWizard
 
 Namespace MappingWizard
-    <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class MappingWizardForm
         Inherits Form
         Implements MetadataMappingContracts.IMappingGrids, MetadataMappingContracts.IPermissionMapping, MetadataMappingContracts.IApprovalMappingView, MetadataMappingContracts.IColumnMappingHost
@@ -12,19 +11,19 @@ Namespace MappingWizard
         ''' "Next" walks toward index 0: it is allowed while mItemQueueNum is above 0. With
         ''' mItemCount 5, Next works from indexes 1 to 4.
         ''' </summary>
-        Public Function CanMoveNext() As Boolean
+        Public Function CanMoveNext() As Boolean Implements MetadataMappingContracts.IApprovalMappingView.CanMoveNext
             Dim CanBeMoved As Boolean = (mItemQueueNum > 0)
             Return CanBeMoved
         End Function
 
-        Public Function CanMovePrevious() As Boolean
+        Public Function CanMovePrevious() As Boolean Implements MetadataMappingContracts.IApprovalMappingView.CanMovePrevious
             ' "Previous" walks toward the last index: it is allowed while mItemQueueNum is below
             ' mItemCount - 1. With mItemCount 5, Previous works from indexes 0 to 3.
             Dim CanBeMoved As Boolean = ((mItemCount - 1) > mItemQueueNum)
             Return CanBeMoved
         End Function
 
-        Public Function DoNext() As Boolean
+        Public Function DoNext() As Boolean Implements MetadataMappingContracts.IApprovalMappingView.DoNext
             Dim blnResult As Boolean = False
             If CanMoveNext() Then
                 ' The index changes before ProcessItem runs, so ProcessItem and LoadSelectedItem
@@ -40,7 +39,7 @@ Namespace MappingWizard
             Return blnResult
         End Function
 
-        Public Function IsFileContentApprovalEnabled() As Boolean
+        Public Function IsFileContentApprovalEnabled() As Boolean Implements MetadataMappingContracts.IApprovalMappingView.IsFileContentApprovalEnabled
             Try
                 Dim LvItem As ListViewItem
                 Dim ItemIndex As Integer = 0
@@ -82,7 +81,7 @@ Namespace MappingWizard
             Return False
         End Function
 
-        Public Function DoPrevious() As Boolean
+        Public Function DoPrevious() As Boolean Implements MetadataMappingContracts.IApprovalMappingView.DoPrevious
             Dim blnResult As Boolean = False
             If CanMovePrevious() Then
                 ' Mirror of DoNext: the index goes up by one before ProcessItem, and

@@ -79,6 +79,8 @@ Namespace Pelvera.Windows.Application.UI
         SeparateThread = CreateNewThreadEverytime
         ' 027's App/Scheduling MoveFilesPage and 022's task activity window load their items so (a new thread).
         WorkerThread = CreateNewThreadEverytime
+        ' 027's ImportForm runs its listings and its Add/Remove all/OK/Cancel work so (a new thread).
+        SingleThreadedApartment = CreateNewThreadEverytime
     End Enum
 
 End Namespace

@@ -732,6 +732,8 @@ Namespace Pelvera.Windows.Application.Utility
             Disk = SHARES_VISIBLE
             ' 027's SelectItemsDialog lists a server's file shares so (the visible disk shares).
             File = SHARES_VISIBLE
+            ' 027's ImportForm lists a server's disk shares so (the visible ones).
+            DiskShare = SHARES_VISIBLE
         End Enum
         ''' <summary>
         ''' This will return list of domains available in the network.

@@ -1,0 +1,336 @@
+' The other version's items dialog (SharePointConnection.ImportForm, the twin of Dialogs.SelectItemsDialog): the types
+' and members it names through hashed names and that no file holds, joined to what the twin reads – the task's items
+' (010's ItemsToImport), the task's site (SiteDetails), the connected destination web (Pelvera.Dockit.Web over 032's
+' SPWeb) and its libraries (SPList) – and the Add work and delegates the dialog calls but does not hold.
+Imports System.Runtime.CompilerServices
+Imports Pelvera.SharePoint.Remoting.UI
+
+Namespace ImportModel
+
+    ''' <summary>The holder of a task's settings, as ImportForm implements it (its opener sets the task).</summary>
+    Public Interface __nfeef056d8539f510519c45c4
+        Inherits ITaskSettingsOwner
+    End Interface
+
+End Namespace
+
+Namespace ActivityExport
+
+    ''' <summary>A holder of the connected destination web (ImportForm; the task wizard's pages hand it on).</summary>
+    Public Interface IImportView
+        Property Web As __n9571a7e38acef1757c493517.SiteDataResult
+    End Interface
+
+End Namespace
+
+Namespace __n9571a7e38acef1757c493517
+
+    ''' <summary>The connected destination web (032's SPWeb through Pelvera.Dockit.Web) under the names ImportForm calls.</summary>
+    Public Class SiteDataResult
+        Inherits Pelvera.Dockit.Web
+        Implements IDisposable
+
+        Private ReadOnly _site As Pelvera.SharePoint.Remoting.SPWeb
+
+        Public Sub New(ByVal web As Pelvera.SharePoint.Remoting.SPWeb)
+            MyBase.New(web)
+            _site = web
+        End Sub
+
+        ''' <summary>The web's lists, each with its base type (1: document library).</summary>
+        Public Function Fi3xsZ() As List(Of SharedItem)
+            Return _site.Lists.Cast(Of Pelvera.SharePoint.Remoting.SPList)().Select(Function(list) New SharedItem(list, Url)).ToList()
+        End Function
+
+        ''' <summary>The library that holds a destination path of this web, or Nothing.</summary>
+        Public Function Ifpm9(ByVal destinationPath As String) As __na01460f4534938b7c36e111a
+            Dim path As Pelvera.Dockit.RemoteWeb = EnsureWeb(destinationPath)
+            If Not path.TryGetList() Then Return Nothing
+            Return New __na01460f4534938b7c36e111a(path.GetList())
+        End Function
+
+        ''' <summary>Nothing is held beyond the connected web, whose lists are read again on each call.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    ''' <summary>A list of the destination web.</summary>
+    Public Class SharedItem
+        Private ReadOnly _list As Pelvera.SharePoint.Remoting.SPList
+        Private ReadOnly _library As Pelvera.Dockit.RemoteList
+
+        Public Sub New(ByVal list As Pelvera.SharePoint.Remoting.SPList, ByVal webUrl As String)
+            _list = list
+            _library = New Pelvera.Dockit.RemoteList(list, webUrl)
+        End Sub
+
+        ''' <summary>The list's base type.</summary>
+        Public Function __n44743630dc4ac83e8f128480() As Integer
+            Return _list.BaseType
+        End Function
+
+        ''' <summary>Whether the list is hidden.</summary>
+        Public Function oTY9vZ() As Boolean
+            Return _list.Hidden
+        End Function
+
+        Public Function RpBinZ() As String
+            Return _list.Title
+        End Function
+
+        ''' <summary>The list as a folder of the tree (its node's tag).</summary>
+        Public Function TsD6oZ() As __na01460f4534938b7c36e111a
+            Return New __na01460f4534938b7c36e111a(_library)
+        End Function
+    End Class
+
+    ''' <summary>A library (or folder) of the destination web.</summary>
+    Public Class __na01460f4534938b7c36e111a
+        Implements IDisposable
+
+        Public Sub New(ByVal library As Pelvera.Dockit.RemoteList)
+            Me.Library = library
+        End Sub
+
+        Public ReadOnly Property Library As Pelvera.Dockit.RemoteList
+
+        ''' <summary>Whether the library stands on the web.</summary>
+        Public Function __ncaf97de34d89f8a7e0b0c006() As Boolean
+            Return Library IsNot Nothing AndAlso Library.GetID() <> Guid.Empty
+        End Function
+
+        Public Function RpBinZ() As String
+            Return Library.GetTitle()
+        End Function
+
+        ''' <summary>Its sub-folders: the stand-in's web model lists libraries, not their folders.</summary>
+        Public Function __n599eb73049ecc196fe421b37() As __nd5b5de99d2c183148bb68d4d
+            Return New __nd5b5de99d2c183148bb68d4d()
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    ''' <summary>A folder's sub-folders.</summary>
+    Public Class __nd5b5de99d2c183148bb68d4d
+        Inherits List(Of __na01460f4534938b7c36e111a)
+    End Class
+
+End Namespace
+
+Namespace __n4048d5bc801d08858d6bc65e
+
+    ''' <summary>
+    ''' The destination tree of ImportForm: the destination web (its connection and URL set by the dialog) as the root, its
+    ''' document libraries below it; each node with its address and kind. The other setters are the settings its designer
+    ''' sets.
+    ''' </summary>
+    Public Class DestinationTreeControl
+        Inherits System.Windows.Forms.TreeView
+
+        Private _connection As Pelvera.Dockit.WebRequestManager
+        Private _siteUrl As String
+
+        Public Sub MqhWXZ(ByVal connection As Pelvera.Dockit.WebRequestManager)
+            _connection = connection
+        End Sub
+
+        Public Sub GC2DiZ(ByVal siteUrl As String)
+            _siteUrl = siteUrl
+        End Sub
+
+        ''' <summary>Builds the tree: the web at the site URL and its document libraries.</summary>
+        Public Sub JCBgP()
+            Nodes.Clear()
+            If String.IsNullOrEmpty(_siteUrl) Then Return
+            Dim root As New DestinationTreeNode(_siteUrl, _siteUrl, SPTreeNodeType.Web, Nothing)
+            Dim message As String = String.Empty
+            Dim web As Pelvera.Dockit.Web = If(_connection Is Nothing, Nothing, _connection.GetFileObject(_siteUrl, message, Nothing))
+            If web IsNot Nothing Then
+                For Each library As Pelvera.Dockit.RemoteList In web.Lists
+                    root.Nodes.Add(New DestinationTreeNode(library.GetTitle(), library.Url, SPTreeNodeType.Library, library))
+                Next
+            End If
+            Nodes.Add(root)
+        End Sub
+
+        Public Sub __n5b3bc4ff08242e682b03ace2(ByVal value As Boolean)
+        End Sub
+        Public Sub __n28037c1f7176de1941f676c2(ByVal value As SPTreeNodeType)
+        End Sub
+        Public Sub FzLDM(ByVal value As Boolean)
+        End Sub
+        Public Sub RtmUD(ByVal value As Object)
+        End Sub
+        Public Sub __n27e03bbd2377fa512d8f760a(ByVal value As Pelvera.SharePoint.Remoting.Search.SearchServiceType)
+        End Sub
+        Public Sub __n7ab579353be6d561b54de78a(ByVal value As Boolean)
+        End Sub
+        Public Sub __n8c7fdb8f4a50d07b6c9a31e4(ByVal value As Object)
+        End Sub
+        Public Sub L5Uc6Z(ByVal value As Boolean)
+        End Sub
+        Public Sub wEZHe(ByVal value As Guid)
+        End Sub
+        Public Sub __n92d17b2c42917ee9d4c95b4a(ByVal value As Object)
+        End Sub
+    End Class
+
+    ''' <summary>A node of the destination tree: the web or a library, with its address.</summary>
+    Public Class DestinationTreeNode
+        Inherits System.Windows.Forms.TreeNode
+
+        Public ReadOnly __nf709115adf08c2bcdd76ebee As SPTreeNodeType
+        Private ReadOnly _url As String
+
+        Public Sub New(ByVal text As String, ByVal url As String, ByVal kind As SPTreeNodeType, ByVal library As Pelvera.Dockit.RemoteList)
+            MyBase.New(text)
+            _url = url
+            __nf709115adf08c2bcdd76ebee = kind
+            Me.Library = library
+        End Sub
+
+        ''' <summary>The library the node stands for (Nothing for the web).</summary>
+        Public ReadOnly Property Library As Pelvera.Dockit.RemoteList
+
+        ''' <summary>The node's address.</summary>
+        Public Function __na125081a0ea7a5c88b26f709() As String
+            Return _url
+        End Function
+    End Class
+
+End Namespace
+
+Namespace AppEnvironmentHost
+
+    Partial Public NotInheritable Class GridNativeHelper
+        ''' <summary>The painting lock, as ImportForm names it around its Remove all.</summary>
+        Public Shared Sub bFim7Z(ByVal handle As IntPtr)
+            Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace SharePointConnection
+
+    ''' <summary>The task's items and site under the names ImportForm calls.</summary>
+    Friend Module ImportFormNames
+
+        <Extension()>
+        Public Function __n3ade963cfeb01a2079936e1c(ByVal task As ImportModel.ContentSource) As Pelvera.Dockit.Importing.Model.ItemsToImport
+            Return task.ItemsToImport
+        End Function
+
+        <Extension()>
+        Public Function gdxfbZ(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport) As DataTable
+            Return items.ContentTable
+        End Function
+
+        <Extension()>
+        Public Sub XiTT(ByVal items As Pelvera.Dockit.Importing.Model.ItemsToImport, ByVal sourcePath As String, ByVal destinationPath As String)
+            items.Remove(sourcePath, destinationPath)
+        End Sub
+
+        <Extension()>
+        Public Function b1HBpZ(ByVal task As ImportModel.ContentSource) As Pelvera.Dockit.Importing.Model.SiteDetails
+            Return task.Site
+        End Function
+
+        <Extension()>
+        Public Function __n9ebc962ef89a3d498e5b5697(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails) As String
+            Return site.URL
+        End Function
+
+    End Module
+
+    Partial Public Class ImportForm
+
+        <System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential, CharSet:=System.Runtime.InteropServices.CharSet.Auto)>
+        Private Structure SHFILEINFO
+            Public hIcon As IntPtr
+            Public iIcon As Integer
+            Public dwAttributes As UInteger
+            <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
+            <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
+        End Structure
+
+        ''' <summary>
+        ''' The shell's file information without the shell (Mono has none), as the twin SelectItemsDialog reads it: the icon
+        ''' of the file's type (&amp;H100 asked), else the system's; the type name of the file's extension ("TXT File"), or "File".
+        ''' </summary>
+        Private Shared Function SHGetFileInfo(ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As UInteger) As Integer
+            If (uFlags And &H100UI) <> 0 Then
+                psfi.hIcon = If(System.IO.File.Exists(pszPath), Icon.ExtractAssociatedIcon(pszPath), SystemIcons.WinLogo).Handle
+            End If
+            Dim extension As String = System.IO.Path.GetExtension(pszPath).TrimStart("."c).ToUpperInvariant()
+            psfi.szTypeName = If(extension.Length = 0, "File", extension & " File")
+            Return 1
+        End Function
+
+        ''' <summary>The icon's handle is the managed icon's, released with it.</summary>
+        Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+            Return True
+        End Function
+
+        Private Delegate Sub ClearNodeNodes()
+        Private Delegate Function AddNodeTree(ByVal node As TreeNode) As Integer
+        Private Delegate Function ResultDelegate(Of T)() As T
+        Private Delegate Sub RefreshStatesCallback()
+        Private Delegate Function AddItem(ByVal itemImage As Bitmap, ByVal sourcePath As String, ByVal destinationPath As String, ByVal check As Boolean, ByVal createTopLevelFolder As String, ByVal folderTraversal As String, ByVal type As String, ByRef contentSize As Long, ByVal listID As String, ByVal listTitle As String, ByVal personalSite As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As Boolean
+
+        ''' <summary>
+        ''' The Add work (its process, started by Add): the selected source folder or file – the tree's selected node, or
+        ''' the list's selected items when the list had the focus – goes into the task's items under the destination
+        ''' URL, with the library of the selected destination node (or the library of the typed URL).
+        ''' </summary>
+        Private Sub AddImportingFolderstoGrid()
+            Dim destinationPath As String = CStr(Me.Invoke(New ResultDelegate(Of String)(Function() DestinationURLTextBox.Text.Trim())))
+            If Not ValidateSourcePath(destinationPath) Then Return
+            Dim library As Pelvera.Dockit.RemoteList = Nothing
+            Dim selected As __n4048d5bc801d08858d6bc65e.DestinationTreeNode = TryCast(Me.Invoke(New ResultDelegate(Of TreeNode)(Function() DestinationTreeView.SelectedNode)), __n4048d5bc801d08858d6bc65e.DestinationTreeNode)
+            If selected IsNot Nothing AndAlso String.Equals(selected.__na125081a0ea7a5c88b26f709(), destinationPath, StringComparison.OrdinalIgnoreCase) Then library = selected.Library
+            If library Is Nothing Then
+                Dim typed As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a = _web.Ifpm9(destinationPath)
+                If typed IsNot Nothing Then library = typed.Library
+            End If
+            Dim listID As String = If(library Is Nothing, String.Empty, library.GetID().ToString())
+            Dim listTitle As String = If(library Is Nothing, String.Empty, library.GetTitle())
+            Dim sources As New List(Of String)
+            If sourceFocused OrElse SourceListView.SelectedItems.Count = 0 Then
+                Dim node As TreeNode = CType(Me.Invoke(New ResultDelegate(Of TreeNode)(Function() SourceTreeView.SelectedNode)), TreeNode)
+                If node IsNot Nothing AndAlso node.Tag IsNot Nothing AndAlso CStr(node.Tag) <> String.Empty Then sources.Add(CStr(node.Tag))
+            Else
+                For Each item As ListViewItem In SourceListView.SelectedItems
+                    If item.Tag IsNot Nothing AndAlso CStr(item.Tag) <> String.Empty Then sources.Add(CStr(item.Tag))
+                Next
+            End If
+            Dim failed As New List(Of String)
+            Me.Invoke(New ResultDelegate(Of Object)(Function()
+                                                        ItemsToImportGrid.DataSource = Nothing
+                                                        Return Nothing
+                                                    End Function))
+            For Each source As String In sources
+                Dim isFolder As Boolean = System.IO.Directory.Exists(source)
+                If Not isFolder AndAlso Not System.IO.File.Exists(source) Then
+                    failed.Add(source)
+                    Continue For
+                End If
+                Dim size As Long = 0
+                Dim icon As Bitmap = GetImage(source).ToBitmap()
+                If Not CBool(Me.Invoke(New AddItem(AddressOf _taskSettings.ItemsToImport.Add), icon, source, destinationPath, False,
+                        If(isFolder, My.Resources.ClientCollectionValue, My.Resources.ServerCollectionValue),
+                        If(isFolder, My.Resources.filesystemFolderCollectionName, My.Resources.filesystemFileCollectionName),
+                        My.Resources.default_NotImplemented, size, listID, listTitle, String.Empty, processStatusUpdater)) Then
+                    failed.Add(source)
+                End If
+            Next
+            If failed.Count > 0 Then
+                Me.Invoke(New ResultDelegate(Of DialogResult)(Function() MessageBox.Show(String.Join(Environment.NewLine, failed), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)))
+            End If
+        End Sub
+
+    End Class
+
+End Namespace
