@@ -61,7 +61,7 @@ namespace Pelvera.DocKIT.Controls
     }
 
     [XmlType("ColumnManager", Namespace = "http://schemas.dockit.example/DocKIT2010/columnmanager/")]
-    public class ColumnManager
+    public partial class ColumnManager
     {
         /// <summary>
         /// Element names are part of the stored XML; renaming them drops saved columns on the next

@@ -1,0 +1,28 @@
+' The mapping value dialog's (MappingWizard.SetValueForm) grouped source list, which no file holds: 020's
+' GroupingCombobox (items listed under the group their GroupMember property names; the highlighted item) under the name
+' the dialog's designer creates it by, with the setters the dialog calls by hashed names.
+Namespace Controls2
+
+    Public Class MappingComboBox
+        Inherits Pelvera.DocKIT.Controls.GroupingCombobox
+
+        Public Sub MQZQi(ByVal mode As DrawMode)
+            Me.DrawMode = mode
+        End Sub
+
+        Public Sub XVFYK(ByVal index As Integer)
+            Me.HighlightIndex = index
+        End Sub
+
+        ''' <summary>The item property that names an item's group.</summary>
+        Public Sub __nddc3de60da903d9d691de45c(ByVal groupMember As String)
+            Me.GroupMember = groupMember
+        End Sub
+
+        ''' <summary>The list's items.</summary>
+        Public Sub Io5fw(ByVal source As Object)
+            Me.DataSource = source
+        End Sub
+    End Class
+
+End Namespace
