@@ -261,6 +261,14 @@ namespace Logging
 		}
 
 		/// <summary>
+		/// Creates the application's error log writer of the given file type (part 039's ExportProgressForm).
+		/// </summary>
+		public static IErrorLogWriter CreateLogger(LogFileType fileType)
+		{
+			return Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(fileType);
+		}
+
+		/// <summary>
 		/// Gets the application's error log writer.
 		/// </summary>
 		public static IErrorLogWriter Instance()
