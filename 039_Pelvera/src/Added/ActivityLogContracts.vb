@@ -124,9 +124,15 @@ Namespace AppHost
         Property ParentNode() As String
     End Interface
 
-    ''' <summary>The log pages of a task (012's IActivityLogViewer).</summary>
+    ''' <summary>The log pages of a task (012's IActivityLogViewer, over the viewer's GridControls pages).</summary>
     Public Interface IActivityLogViewer
-        Inherits App.Core.IActivityLogViewer
+        Property TaskName() As String
+        Property TaskType() As String
+        Property ActivityLogPath() As String
+        Property TaskActivityPages() As List(Of GridControls.ActivityPage)
+        Sub Initialize(ByVal pageViewName As String)
+        Sub Load(ByVal pageViewName As String)
+        Function CancelLoad(ByVal pageViewName As String) As Boolean
     End Interface
 
     ''' <summary>What opens the activity viewer for a log entry and its pages (012's IActivityDialogLoader).</summary>

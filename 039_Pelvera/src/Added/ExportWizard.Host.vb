@@ -27,7 +27,7 @@ Namespace usynL
     End Interface
 
     ''' <summary>The status dialog's Cancel was clicked.</summary>
-    Public Class ProcessCancelEventArgs
+    Partial Public Class ProcessCancelEventArgs
         Inherits EventArgs
     End Class
 
