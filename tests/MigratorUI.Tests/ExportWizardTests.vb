@@ -264,7 +264,7 @@ Public Class ExportWizardTests
 
     ' The publish wizard's navigator as the pages see it (its own, App/ExportTasks ExportTaskView, is not built): the
     ' task's settings.
-    Private NotInheritable Class ExportTaskHost
+    Friend NotInheritable Class ExportTaskHost
         Implements Pelvera.Windows.Application.UI.INavigator, ActivityLogExport.IExportTaskHost
 
         Private settings As TaskSettings

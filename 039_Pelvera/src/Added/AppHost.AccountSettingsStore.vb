@@ -8,7 +8,8 @@ Namespace AppHost
 
     Public NotInheritable Class AccountSettingsStore
 
-        Private Sub New()
+        ''' <summary>The publish wizard's schedule page creates one (ExportWizard/AuthenticationSchedulePage.vb:111).</summary>
+        Public Sub New()
         End Sub
 
         ''' <summary>The configuration folder (proxy settings).</summary>

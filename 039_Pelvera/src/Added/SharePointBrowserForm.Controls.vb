@@ -61,7 +61,8 @@ Partial Class SharePointBrowserForm
     Friend WithEvents StatusToolLabel As System.Windows.Forms.ToolStripLabel
     Friend WithEvents StatusToolStrip As System.Windows.Forms.ToolStrip
     Friend WithEvents ThirdTabPage As System.Windows.Forms.TabPage
-    Friend WithEvents TitleLabel As System.Windows.Forms.Label
+    ' No handler names it: a plain field (a WithEvents one would clash with the unused _titleLabel of the other layout).
+    Friend TitleLabel As System.Windows.Forms.Label
     Friend WithEvents ToolStripTitle As System.Windows.Forms.ToolStripLabel
     Friend WithEvents ToolbarActionButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolbarButton As System.Windows.Forms.ToolStripButton
@@ -82,5 +83,33 @@ Partial Class SharePointBrowserForm
     Friend WithEvents ViewMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents WindowMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents btnAdd As System.Windows.Forms.Button
+    ' Controls whose events the form's handlers name (Handles) and that no half creates (the .2 half's layout is another
+    ' version's): declared so that the handlers are joined; without an instance their events are never raised.
+    ' MoveUpButton, MoveDownButton, DestinationSearchButton, SourceTabControl (and CancelButton, TitleLabel) are the
+    ' WithEvents fields that SharePointBrowserForm.vb declares as _moveUpButton, … (VB names a WithEvents field's backing
+    ' field so): one of each pair must go before the form compiles.
+    Friend WithEvents ClearDataButton As System.Windows.Forms.Button
+    Friend WithEvents EmptyActionButton As System.Windows.Forms.Button
+    Friend WithEvents FilterButton As System.Windows.Forms.Button
+    Friend WithEvents LoadButton As System.Windows.Forms.Button
+    Friend WithEvents MoveToTopButton As System.Windows.Forms.Button
+    Friend WithEvents ReloadButton As System.Windows.Forms.Button
+    Friend WithEvents PrimaryRefreshButton As System.Windows.Forms.Button
+    Friend WithEvents SecondaryRefreshButton As System.Windows.Forms.Button
+    Friend WithEvents CurrentPageButton As System.Windows.Forms.Button
+    Friend WithEvents NextPageButton As System.Windows.Forms.Button
+    Friend WithEvents PreviousPageButton As System.Windows.Forms.Button
+    Friend WithEvents PrimaryGoButton As System.Windows.Forms.Button
+    Friend WithEvents SecondaryGoButton As System.Windows.Forms.Button
+    Friend WithEvents SearchButton As System.Windows.Forms.Button
+    Friend WithEvents PageNumberTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents SecondaryPageNumberTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents PrimaryNavigateDropDown As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents SecondaryNavigateDropDown As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents DestinationSearchLinkLabel As System.Windows.Forms.LinkLabel
+    Friend WithEvents SourceSearchLinkLabel As System.Windows.Forms.LinkLabel
+    Friend WithEvents ContentTreeView As System.Windows.Forms.TreeView
+    Friend WithEvents TargetItemsView As System.Windows.Forms.ListView
+    Friend WithEvents secondaryList As System.Windows.Forms.ListView
 End Class
 End Namespace

@@ -54,6 +54,10 @@ Namespace Pelvera.Windows.Application.Schedule
         ' The same run types under the names of the list updater's export task page (022 AllListUpdatingWizard/ExportTaskSettingsView).
         MonthDayOfWeek = RunMonthlyDayOfWeek
         OnIdle = RunOnIdle
+        ' The same run types under the names of the publish wizard's schedule page (039 ExportWizard/AuthenticationSchedulePage).
+        MonthlyRelative = RunMonthlyDayOfWeek
+        OnStartUp = RunAtStartup
+        OnLogon = RunAtLogon
     End Enum
 
 End Namespace

@@ -1,0 +1,94 @@
+' What the publish wizard's task name, schedule and accounts page (ExportWizard/AuthenticationSchedulePage) calls and no
+' file holds, written from the page and from the migrator's own page of the same layout (Wizards/Views/TaskSettingsView:
+' its radios "Run Later", "Run Now", "Schedule" stand where this page's NoSchedule/ManualRun/ScheduledRun radios do):
+'  - ScheduleDialogs: the scheduler's password, advanced-options and month dialogs (017's SchedulePasswordDialog,
+'    ScheduleAdvancedOptionsDialog, ScheduleMonthOptionsDialog, which the migrator's page opens on the same settings)
+'    under the names this page creates them by;
+'  - AccountSettingsStore: the task name checks the migrator's page makes (035's TaskManagerBase.IsValidFileName,
+'    IsTaskExists) and the "run now" choice it hands on (TaskManagerBase.RunTaskNow);
+'  - CredentialStore: the two account tests of the page's log line for a chosen account that is no stored profile
+'    (a judgement, the names being hashed: a name was given, and it is not the signed-on account);
+'  - the task's type and its name setter under the hashed names (as PF7lmZ reads the name, Added/RemotingHelpers.vb).
+Imports System.Runtime.CompilerServices
+Imports Pelvera.XPlica
+
+Namespace ScheduleDialogs
+
+    Public Class ScheduleSettingsDialog
+        Inherits Pelvera.Windows.Application.Schedule.SchedulePasswordDialog
+
+        Public Sub New(ByVal settings As Pelvera.Windows.Application.Schedule.ISchedulePasswordSettings)
+            MyBase.New(settings)
+        End Sub
+    End Class
+
+    Public Class SsmaA
+        Inherits Pelvera.Windows.Application.Schedule.ScheduleAdvancedOptionsDialog
+
+        Public Sub New(ByVal settings As Pelvera.Windows.Application.Schedule.IScheduleAdvancedOptions)
+            MyBase.New(settings)
+        End Sub
+    End Class
+
+    Public Class ScheduleMonthlyDialog
+        Inherits Pelvera.Windows.Application.Schedule.ScheduleMonthOptionsDialog
+
+        Public Sub New(ByVal settings As Pelvera.Windows.Application.Schedule.IScheduleMonthOptions)
+            MyBase.New(settings)
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace AppHost
+
+    Partial Public NotInheritable Class AccountSettingsStore
+
+        ''' <summary>True when the name can be a task's (folder) name.</summary>
+        Public Shared Function __n6dbb310a0f34c2517729254c(ByVal taskName As String) As Boolean
+            Return TaskManagerBase.IsValidFileName(taskName)
+        End Function
+
+        ''' <summary>True when a task of this name is saved.</summary>
+        Public Shared Function RQ2tB(ByVal taskName As String) As Boolean
+            Return TaskManagerBase.IsTaskExists(taskName)
+        End Function
+
+        ''' <summary>Whether the task runs as soon as the wizard is finished.</summary>
+        Public Shared Sub eUOHfZ(ByVal runNow As Boolean)
+            TaskManagerBase.RunTaskNow = runNow
+        End Sub
+
+    End Class
+
+    Partial Public Class CredentialStore
+
+        ''' <summary>True when an account name was given.</summary>
+        Public Shared Function __ne53a97dc645d50aa04606784(ByVal userName As String) As Boolean
+            Return Not String.IsNullOrEmpty(userName)
+        End Function
+
+        ''' <summary>True when the name is the signed-on account (domain\user), which needs no stored profile.</summary>
+        Public Shared Function o0cs6Z(ByVal userName As String) As Boolean
+            Return String.Equals(userName, Environment.UserDomainName & "\" & Environment.UserName, StringComparison.OrdinalIgnoreCase)
+        End Function
+
+    End Class
+
+End Namespace
+
+Public Module TaskBaseHashedNames
+
+    ''' <summary>The task's type, which the page searches for the task kinds it treats apart.</summary>
+    <Extension()>
+    Public Function __n092b58ae8835945738faf618(ByVal task As TaskBase) As String
+        Return task.TaskType
+    End Function
+
+    ''' <summary>Names the task (PF7lmZ reads the name back).</summary>
+    <Extension()>
+    Public Sub PF2p2Z(ByVal task As TaskBase, ByVal taskName As String)
+        task.TaskName = taskName
+    End Sub
+
+End Module
