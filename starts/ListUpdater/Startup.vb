@@ -6,11 +6,12 @@
 '                                                                task has opens the wizard for a new task, whose action
 '                                                                (its sub task type, e.g. Update) the third argument names
 '     ListUpdater.exe <task> <task type> copy <new task name>    the task copier (022 ActivityLogExport.TaskCopier)
+'     ListUpdater.exe <task> <task type> results <log folder>    a run's results viewer (Startup.Results.vb)
 ' A saved task runs through 002 (AppText.exe <task>).
 Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.Windows.Application.Usage
 
-Module Startup
+Partial Module Startup
 
     <STAThread()> Public Sub Main()
         Environment.CurrentDirectory = Application.StartupPath
@@ -48,6 +49,7 @@ Module Startup
         If arguments.Length = 4 AndAlso String.Equals(arguments(2), "copy", StringComparison.OrdinalIgnoreCase) Then
             Return CopyTask(taskName, taskType, arguments(3))
         End If
+        If IsResultsVerb(arguments) Then Return ShowTaskResults(taskName, taskType, arguments(3))
         If arguments.Length <= 3 Then
             Return ShowTaskWizard(taskName, taskType, If(arguments.Length = 3, arguments(2), String.Empty))
         End If

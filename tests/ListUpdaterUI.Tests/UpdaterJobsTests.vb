@@ -1,0 +1,78 @@
+Imports System.Reflection
+Imports Pelvera.DocKIT.AllList.Updating.Schema
+Imports Pelvera.Windows.Application.Data
+Imports Pelvera.Windows.Application.Logging
+
+''' <summary>
+''' The list updater's jobs through the screens that its start (starts/ListUpdater) opens, behind its licence check
+''' (Startup.Run).
+''' </summary>
+Public Class UpdaterJobsTests
+
+    ''' <summary>
+    ''' Job 4, a run's results: "task type results folder" opens the results viewer in its window with one tab per
+    ''' page, statistics first, loaded from the counts that the runner saved in the run's activity log folder; the
+    ''' window's save command (after its file dialog) writes the pages to a workbook. A folder that holds no run opens nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub ResultsArgumentsShowTheRunsStatisticsAndSaveThemToAWorkbook()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "allListResults_" & Guid.NewGuid().ToString("N"))
+        Dim logFolder As String = Path.Combine(root, "ActivityLogFolder")
+        Directory.CreateDirectory(logFolder)
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = root
+        Try
+            ' What the runner saves for a run that failed before it reached its list (UpdateRunner.TrackListItemProcessCount).
+            Dim counts As New ExportProcessResult()
+            Dim details As ExportProcessResult.TaskProcessDetailsRow = counts.TaskProcessDetails.NewTaskProcessDetailsRow()
+            details.TotalTaskErrorCount = 1
+            counts.TaskProcessDetails.AddTaskProcessDetailsRow(details)
+            counts.WriteXml(Path.Combine(logFolder, "ListItemProcessCountFile"))
+            Call New LibrarySettings().WriteXml(Path.Combine(logFolder, "ListSettingsFile"))
+
+            Dim workbook As String = Path.Combine(root, "results.xlsx")
+            Dim tabs As String() = Nothing
+            Dim statisticsRows As Integer = -1
+            Dim ticks As Integer = 0
+            Using timer As New Timer()
+                timer.Interval = 200
+                AddHandler timer.Tick, Sub()
+                                           Dim window As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(open) open.GetType().Name = "TaskActivityForm")
+                                           If window Is Nothing OrElse tabs IsNot Nothing Then Return
+                                           ticks += 1
+                                           ' No window manager under Xvfb: the window's activation (which loads it) is raised here.
+                                           If ticks = 1 Then GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, New Object() {EventArgs.Empty})
+                                           Dim pages As TabControl = window.Controls.Find("TaskActivityPageContainer", True).OfType(Of TabControl)().Single()
+                                           Dim statistics As DataGridView = AllControls(pages.TabPages(0)).OfType(Of DataGridView)().First()
+                                           If statistics.Rows.Count = 0 AndAlso ticks < 25 Then Return
+                                           statisticsRows = statistics.Rows.Count
+                                           tabs = pages.TabPages.Cast(Of TabPage)().Select(Function(page) page.Text).ToArray()
+                                           ' The save command after its file dialog (Mono's file dialog can't be answered here).
+                                           Dim saver As Object = window.GetType().GetField("activityViewContentAccessors", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(window)
+                                           CallByName(saver, "Serialize", CallType.Method, tabs(0), workbook)
+                                           window.DialogResult = DialogResult.Cancel
+                                       End Sub
+                timer.Start()
+                Assert.True(ListUpdater.Startup.Run({"UpdateContacts", "AllListUpdatingBatchMode", "results", logFolder}))
+                timer.Stop()
+            End Using
+            Assert.Equal({"UpdateTaskStatistics", "UpdateTaskIgnoredActivity", "UpdateTaskErrorActivityDetails", "UpdateTaskRecordLevelActivity", "UpdateTaskSettings", "UpdateTaskResolutionToCommonErrors"}, tabs)
+            Assert.Equal(1, statisticsRows)
+            ' Of the sheets only the detailed log's comes out here: its rows are read through Jet OLE DB (none under Mono),
+            ' and the statistics sheet of a run without lists is not written (README).
+            Assert.Equal({"TaskActivityDetailsSheetName"}, OpenXmlManager.Getsheets(workbook).ToArray())
+            Assert.False(ListUpdater.Startup.Run({"UpdateContacts", "AllListUpdatingBatchMode", "results", Path.Combine(root, "NoRun")}))
+        Finally
+            ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+            ErrorLog.ActiveErrorLogWriter = Nothing
+            Try
+                Directory.Delete(root, True)
+            Catch
+            End Try
+        End Try
+    End Sub
+
+    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(AllControls(child)))
+    End Function
+
+End Class
