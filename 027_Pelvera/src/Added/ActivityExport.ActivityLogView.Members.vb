@@ -48,23 +48,14 @@ End Namespace
 
 Namespace jDxyR
     Partial Public NotInheritable Class FilterQuoter
-        Public Shared Function Quote(ByVal value As Object) As String
-            Return __n96f397fa6b31703baea07a75(value)
-        End Function
-
+        ' Quote: Added/TaskWizard.Pages.vb.
         Public Shared Function QuoteValue(ByVal value As Object) As String
             Return __n96f397fa6b31703baea07a75(value)
         End Function
     End Class
 End Namespace
 
-Namespace LoggerProvider
-    Partial Public NotInheritable Class LogManager
-        Public Shared Function GetLogger() As Pelvera.Windows.Application.Logging.IErrorLogWriter
-            Return Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter
-        End Function
-    End Class
-End Namespace
+' LoggerProvider.LogManager.GetLogger: Added/TaskWizard.Pages.vb.
 
 Namespace ApplicationHost
     ''' <summary>The painting lock of a grid under the names ActivityLogView calls (020's GridView lock).</summary>
