@@ -5,10 +5,10 @@
 '   (CompanyInfo.EditionType), its web 032's SPWeb (project alias ImportResult; GetWebSharePointObjectModel = Connect);
 ' - TaskSettings2.RequestSettings = the task's site (App2.SiteAccount over 010's SiteDetails: URL, Authentication,
 '   Provider, UseCurrentlyLoggedOnUser, DomainUserName, SaveCredentials);
-' - the navigator it takes the task from and hands the web to (TaskWizardNavigator = App2.ITaskSettingsHost, a project
-'   alias; MappingWizard.ILocalizable.Web);
-' - AccountValidator's profile members over 016's profile store; HelpDialog = the web SSO dialog (Prepare starts its
-'   companion program, as WebSsoDashboardDialog.LaunchAssistant); IWebAppStatusService = the site activity contract the
+' - the navigator it takes the task from and hands the web to (TaskWizardNavigator, project alias of
+'   App2.TaskWizardNavigator: the holder of the task's settings; MappingWizard.ILocalizable.Web);
+' - AccountValidator's profile members over 016's profile store; HelpDialog (ActivityDialogs) = the web SSO dialog
+'   (Prepare starts its companion program, as WebSsoDashboardDialog.LaunchAssistant); IWebAppStatusService = the site activity contract the
 '   dashboard talks to (project alias); WebApplicationFinder: the web applications of the SharePoint farm on this machine
 '   (none: no farm here); the log names LogSources/LogEvents/ProfileLog and the page's resource texts (placeholders:
 '   their own names).
@@ -20,21 +20,7 @@ Namespace App.Scheduling
         Private objTaskManagement As IRequestManager
     End Class
 
-    ''' <summary>The web SSO dialog (the schedule and site pages' link).</summary>
-    Friend Class HelpDialog
-        Inherits Pelvera.Dockit.UIManagement.Dialogs.WebSsoDashboardDialog
-
-        Public Sub New(ByVal siteUrl As String)
-            MyBase.New(siteUrl)
-        End Sub
-
-        ''' <summary>Starts the companion program that keeps the site sign-in before a web SSO site is connected.</summary>
-        Public Shared Sub Prepare()
-            LaunchAssistant()
-        End Sub
-    End Class
-
-    Friend NotInheritable Class CompanyInfo
+    Public NotInheritable Class CompanyInfo
         Private Sub New()
         End Sub
 
@@ -46,7 +32,7 @@ Namespace App.Scheduling
         End Property
     End Class
 
-    Friend NotInheritable Class WebApplicationFinder
+    Public NotInheritable Class WebApplicationFinder
         Private Sub New()
         End Sub
 
@@ -127,6 +113,30 @@ Namespace App.Scheduling
 
 End Namespace
 
+Namespace ActivityDialogs
+
+    ''' <summary>The web SSO dialog (the schedule page's link; the site pages prepare its session before a web SSO site is
+    ''' connected).</summary>
+    Friend Class HelpDialog
+        Inherits Pelvera.Dockit.UIManagement.Dialogs.WebSsoDashboardDialog
+
+        Public Sub New(ByVal siteUrl As String)
+            MyBase.New(siteUrl)
+        End Sub
+
+        ''' <summary>Starts the companion program that keeps the site sign-in.</summary>
+        Public Shared Sub Prepare()
+            LaunchAssistant()
+        End Sub
+
+        ''' <summary>The same under the OneDrive credentials page's name (before a Live ID site is connected).</summary>
+        Public Shared Sub ResetLiveSession()
+            Prepare()
+        End Sub
+    End Class
+
+End Namespace
+
 Namespace ListingNamespace
 
     ''' <summary>The site connection of the credential views: 032's HttpRequestManager (same constructor).</summary>
@@ -141,6 +151,18 @@ Namespace ListingNamespace
         Public Function GetWebSharePointObjectModel(ByVal url As String, ByRef fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As Pelvera.SharePoint.Remoting.SPWeb
             Return Connect(url, fileUrl, updater)
         End Function
+
+        ''' <summary>The same connection under the OneDrive credentials page's name.</summary>
+        Public Function Authenticate(ByVal url As String, ByVal fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As Pelvera.SharePoint.Remoting.SPWeb
+            Return Connect(url, fileUrl, updater)
+        End Function
+
+        ''' <summary>Whether the page asked to connect without the proxy (032's requests always take the system proxy).</summary>
+        Public ReadOnly Property IsProxyIgnored As Boolean
+
+        Public Sub IgnoreProxy(ByVal ignore As Boolean)
+            _IsProxyIgnored = ignore
+        End Sub
     End Class
 
 End Namespace

@@ -39,13 +39,25 @@ namespace Contracts
 
 namespace Contracts
 {
-    /// <summary>What 027's credentials page (App/Scheduling/CredentialsView) asks of AppPaths.</summary>
+    /// <summary>What 027's credentials pages (App/Scheduling/CredentialsView, CredentialsWizardView) ask of AppPaths.</summary>
     public partial class AppPaths
     {
         /// <summary>Splits an account (DOMAIN\user or user@domain) into its user and domain names (016's task manager).</summary>
         public static bool ParseProfile(string account, ref string userName, ref string domainName)
         {
             return Pelvera.DMS.TaskManager.GetUserAndDomainName(account, ref userName, ref domainName);
+        }
+
+        /// <summary>The same split under the name the OneDrive credentials page (CredentialsWizardView) calls.</summary>
+        public static bool SplitUserName(string account, ref string userName, ref string domainName)
+        {
+            return ParseProfile(account, ref userName, ref domainName);
+        }
+
+        /// <summary>The address part of the site health service's named pipe (a hidden string: its own name).</summary>
+        public static string GetNamedPipeAddress()
+        {
+            return nameof(GetNamedPipeAddress);
         }
 
         /// <summary>The name the web application check service is reached under (a hidden string: its own name).</summary>

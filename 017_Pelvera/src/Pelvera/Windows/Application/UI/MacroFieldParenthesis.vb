@@ -81,6 +81,7 @@ Namespace Pelvera.Windows.Application.UI
         ' 027's App/Scheduling MoveFilesPage and 022's task activity window load their items so (a new thread).
         WorkerThread = CreateNewThreadEverytime
         Worker = CreateNewThreadEverytime
+        MultipleThread = CreateNewThreadEverytime
     End Enum
 
 End Namespace
