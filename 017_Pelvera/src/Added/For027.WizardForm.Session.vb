@@ -31,6 +31,11 @@ Namespace Pelvera.Windows.Application.UI
             Return IsWizardMode(form)
         End Function
 
+        ''' <summary>The same test under ActivityView's name.</summary>
+        Public Shared Function IsWizardDialog(ByVal form As System.Windows.Forms.Form) As Boolean
+            Return IsWizardMode(form)
+        End Function
+
     End Class
 
 End Namespace

@@ -6,7 +6,7 @@ Namespace FileSystemUtilities
     ''' The other version's file helpers (ActivityDialogs' results form): the counts and sizes of the files under a
     ''' source path of a run, written from the calls.
     ''' </summary>
-    Public NotInheritable Class FileUtilities
+    Partial Public NotInheritable Class FileUtilities
 
         Private Sub New()
         End Sub

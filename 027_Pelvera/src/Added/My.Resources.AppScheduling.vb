@@ -1,4 +1,4 @@
-' The resource texts of the other-version App/Scheduling views (CredentialsView …) that no resource file of the first
+' The resource texts of the other-version App/Scheduling views (CredentialsView, ActivityView) that no resource file of the first
 ' commit holds. Placeholders, their own names.
 Namespace My.Resources
     Partial Friend Module Resources
@@ -70,6 +70,51 @@ Namespace My.Resources
         Friend ReadOnly Property CheckingAccessLevel() As String
             Get
                 Return NameOf(CheckingAccessLevel)
+            End Get
+        End Property
+        Friend ReadOnly Property can_not_view_validate_settings() As String
+            Get
+                Return NameOf(can_not_view_validate_settings)
+            End Get
+        End Property
+        Friend ReadOnly Property ValidationDuration() As String
+            Get
+                Return NameOf(ValidationDuration)
+            End Get
+        End Property
+        Friend ReadOnly Property ConvertTypeMirror() As String
+            Get
+                Return NameOf(ConvertTypeMirror)
+            End Get
+        End Property
+        Friend ReadOnly Property ConvertTypeBack() As String
+            Get
+                Return NameOf(ConvertTypeBack)
+            End Get
+        End Property
+        Friend ReadOnly Property UpdateType() As String
+            Get
+                Return NameOf(UpdateType)
+            End Get
+        End Property
+        Friend ReadOnly Property ActivityLogFilePath() As String
+            Get
+                Return NameOf(ActivityLogFilePath)
+            End Get
+        End Property
+        Friend ReadOnly Property activity_log_viewer() As String
+            Get
+                Return NameOf(activity_log_viewer)
+            End Get
+        End Property
+        Friend ReadOnly Property activity_log_viewer_banner() As String
+            Get
+                Return NameOf(activity_log_viewer_banner)
+            End Get
+        End Property
+        Friend ReadOnly Property can_not_load_detail() As String
+            Get
+                Return NameOf(can_not_load_detail)
             End Get
         End Property
     End Module

@@ -39,13 +39,19 @@ namespace Contracts
 
 namespace Contracts
 {
-    /// <summary>What 027's credentials pages (App/Scheduling/CredentialsView, CredentialsWizardView) ask of AppPaths.</summary>
+    /// <summary>What 027's credentials and check pages (App/Scheduling/CredentialsView, CredentialsWizardView, ActivityView) ask of AppPaths.</summary>
     public partial class AppPaths
     {
         /// <summary>Splits an account (DOMAIN\user or user@domain) into its user and domain names (016's task manager).</summary>
         public static bool ParseProfile(string account, ref string userName, ref string domainName)
         {
             return Pelvera.DMS.TaskManager.GetUserAndDomainName(account, ref userName, ref domainName);
+        }
+
+        /// <summary>The folder of the tasks' activity logs (027's ActivityView): the task manager's history folder.</summary>
+        public static string GetLogFolderPath()
+        {
+            return Pelvera.DMS.TaskManager.TaskHistoryFolderPath;
         }
 
         /// <summary>The same split under the name the OneDrive credentials page (CredentialsWizardView) calls.</summary>
