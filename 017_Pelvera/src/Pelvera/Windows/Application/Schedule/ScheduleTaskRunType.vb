@@ -64,6 +64,8 @@ Namespace Pelvera.Windows.Application.Schedule
         RunOnSystemStartup = RunAtStartup
         RunOnLogon = RunAtLogon
         RunWhenIdle = RunOnIdle
+        ' The same run types under the names of the publish wizard's schedule page (039 ExportWizard/AuthenticationSchedulePage); OnStartUp, OnLogon above.
+        MonthlyRelative = RunMonthlyDayOfWeek
     End Enum
 
 End Namespace

@@ -82,6 +82,8 @@ Namespace Pelvera.Windows.Application.UI
         WorkerThread = CreateNewThreadEverytime
         Worker = CreateNewThreadEverytime
         MultipleThread = CreateNewThreadEverytime
+        ' 027's ImportForm runs its listings and its Add/Remove all/OK/Cancel work so (a new thread).
+        SingleThreadedApartment = CreateNewThreadEverytime
     End Enum
 
 End Namespace
