@@ -5,12 +5,12 @@ Namespace Pelvera.Windows.Application.UI
     ''' site credential they built and reach its Next button: IsNewTask
     ''' tells whether the wizard shown in the form creates a new task (any other form creates none); ScheduleTaskPage asks
     ''' whether its form is a wizard (IsLastViewInTree: Finish is offered on every page outside the wizard, as
-    ''' IsWizardMode tells). The session is the task wizard's (020's DocumentTools.ITaskWizard, which this layer does not
-    ''' see), so it is kept untyped.
+    ''' IsWizardMode tells). The session is the task wizard's; the views read only whether it creates a new task
+    ''' (IWizardSessionState: 020's DocumentTools.ITaskWizard has the same member, and this layer does not see 020).
     ''' </summary>
     Partial Public Class WizardForm
 
-        Public Property WizardBaseObject As Object
+        Public Property WizardBaseObject As IWizardSessionState
 
         ''' <summary>The site credential the credentials view last built (the later views connect with it).</summary>
         Public Property Credential As System.Net.ICredentials
@@ -24,7 +24,7 @@ Namespace Pelvera.Windows.Application.UI
 
         Public Shared Function IsNewTask(ByVal form As System.Windows.Forms.Form) As Boolean
             Dim wizard As WizardForm = TryCast(form, WizardForm)
-            Return wizard IsNot Nothing AndAlso wizard.WizardBaseObject IsNot Nothing AndAlso CBool(wizard.WizardBaseObject.ISNewTask)
+            Return wizard IsNot Nothing AndAlso wizard.WizardBaseObject IsNot Nothing AndAlso wizard.WizardBaseObject.ISNewTask
         End Function
 
         Public Shared Function IsLastViewInTree(ByVal form As System.Windows.Forms.Form) As Boolean
@@ -37,5 +37,10 @@ Namespace Pelvera.Windows.Application.UI
         End Function
 
     End Class
+
+    ''' <summary>What the wizard form's views read from its session.</summary>
+    Public Interface IWizardSessionState
+        ReadOnly Property ISNewTask As Boolean
+    End Interface
 
 End Namespace

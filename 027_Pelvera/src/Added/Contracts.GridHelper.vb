@@ -48,7 +48,7 @@ Namespace Contracts
     ''' The OLE DB connection string of an activity-log file, as the results form calls it: 010's
     ''' Contracts.ConnectionStringHelper (the table name to read comes back in the second argument).
     ''' </summary>
-    Public NotInheritable Class ConnectionStringBuilder
+    Partial Public NotInheritable Class ConnectionStringBuilder
 
         Private Sub New()
         End Sub

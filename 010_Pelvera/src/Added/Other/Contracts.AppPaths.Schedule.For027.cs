@@ -39,7 +39,7 @@ namespace Contracts
 
 namespace Contracts
 {
-    /// <summary>What 027's credentials and check pages (App/Scheduling/CredentialsView, CredentialsWizardView, ActivityView) ask of AppPaths.</summary>
+    /// <summary>What 027's credentials and check pages (App/Scheduling/CredentialsView, CredentialsWizardView, ActivityView, MetadataFilePage) ask of AppPaths.</summary>
     public partial class AppPaths
     {
         /// <summary>Splits an account (DOMAIN\user or user@domain) into its user and domain names (016's task manager).</summary>
@@ -52,6 +52,18 @@ namespace Contracts
         public static string GetLogFolderPath()
         {
             return Pelvera.DMS.TaskManager.TaskHistoryFolderPath;
+        }
+
+        /// <summary>The folder MetadataFilePage writes its sample metadata files to (the task manager's temporary folder).</summary>
+        public static string TemporaryFolderPath()
+        {
+            return Pelvera.DMS.TaskManager.TempFolderPath;
+        }
+
+        /// <summary>The program's folder.</summary>
+        public static string ApplicationPath()
+        {
+            return System.AppDomain.CurrentDomain.BaseDirectory;
         }
 
         /// <summary>The same split under the name the OneDrive credentials page (CredentialsWizardView) calls.</summary>

@@ -77,7 +77,7 @@ Public Class MetadataFilePage
         Get
             ' Or does not short-circuit, so IsNewTask is always evaluated. Finish is offered on
             ' the last page or whenever an existing task is edited.
-            Return Navigator.NextViewName = String.Empty Or (Not TaskWizard.WizardForm.IsNewTask(Me.ParentForm))
+            Return Navigator.NextViewName = String.Empty Or (Not Pelvera.Windows.Application.UI.WizardForm.IsNewTask(Me.ParentForm))
         End Get
     End Property
 
@@ -473,7 +473,7 @@ Public Class MetadataFilePage
     ''' <remarks></remarks>
     Private Sub FillDeselectColumns()
         Try
-            isNewTask = CType(Me.ParentForm, TaskWizard.WizardForm).WizardBaseObject.ISNewTask
+            isNewTask = CType(Me.ParentForm, Pelvera.Windows.Application.UI.WizardForm).WizardBaseObject.ISNewTask
             If taskSettings.GetMetadataSettings().GetColumnFilter().GetColumns().Count >= 0 And isNewTask = False Then
                 ' For an existing task, Select All was just set by PopulateMetadataColumns.
                 ' Clearing it here with updatingSelection False runs chkSelectAll_CheckedChanged,
@@ -623,15 +623,15 @@ Public Class MetadataFilePage
         Dim m_fileStreamWriter As StreamWriter = Nothing
 
         Dim filePath As String = Nothing
-        Dim dateTimeFormat As String = Resources.DateTimeFormat
+        Dim dateTimeFormat As String = My.Resources.DateTimeFormat
 
         Try
             'GET THE TEMP PATH
-            filePath = IO.Path.Combine(Contracts.AppPaths.TemporaryFolderPath(), Date.Now.ToString(dateTimeFormat))
+            filePath = System.IO.Path.Combine(Contracts.AppPaths.TemporaryFolderPath(), Date.Now.ToString(dateTimeFormat))
 
             If CType(taskSettings, Contracts.ITaskSettings).GetTaskType() = Forms Then
                 'READ FROM THE RESOURCE
-                strData = Assembly.GetExecutingAssembly().GetManifestResourceStream(Resources.forms31csv)
+                strData = Assembly.GetExecutingAssembly().GetManifestResourceStream(My.Resources.forms31csv)
                 'CHECK WHETHER THE STREAM IS AVAILABLE OR NOT
                 If strData IsNot Nothing Then
                     'CHECK WHETHER THE DIRECTORY EXISTS OR NOT
@@ -640,7 +640,7 @@ Public Class MetadataFilePage
                         Directory.CreateDirectory(filePath)
                     End If
                     'CREATE THE CSV FILE 
-                    bf = New FileStream(String.Concat(filePath, Resources.formelvia31csv), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                    bf = New FileStream(String.Concat(filePath, My.Resources.formelvia31csv), FileMode.OpenOrCreate, FileAccess.ReadWrite)
                     ' The file above is opened with OpenOrCreate, which does not truncate an
                     ' existing file. This copy relies on the timestamped folder being new.
                     blReader = New StreamReader(strData)
@@ -652,11 +652,11 @@ Public Class MetadataFilePage
                     If m_fileStreamWriter IsNot Nothing Then
                         m_fileStreamWriter.Flush()
                     End If
-                    Diagnostics.Process.Start(String.Concat(filePath, Resources.formelvia31csv))
+                    Diagnostics.Process.Start(String.Concat(filePath, My.Resources.formelvia31csv))
                 End If
             Else
                 'READ FROM THE RESOURCE
-                strData = Assembly.GetExecutingAssembly().GetManifestResourceStream(Resources.forms32csv)
+                strData = Assembly.GetExecutingAssembly().GetManifestResourceStream(My.Resources.forms32csv)
                 'CHECK WHETHER THE STREAM IS AVAILABLE OR NOT
                 If strData IsNot Nothing Then
                     'CHECK WHETHER THE DIRECTORY EXISTS OR NOT
@@ -665,7 +665,7 @@ Public Class MetadataFilePage
                         Directory.CreateDirectory(filePath)
                     End If
                     'CREATE THE CSV FILE 
-                    bf = New FileStream(String.Concat(filePath, Resources.formelvia32csv), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                    bf = New FileStream(String.Concat(filePath, My.Resources.formelvia32csv), FileMode.OpenOrCreate, FileAccess.ReadWrite)
                     blReader = New StreamReader(strData)
                     gstrContent = blReader.ReadToEnd()
                     m_fileStreamWriter = New StreamWriter(bf)
@@ -673,12 +673,12 @@ Public Class MetadataFilePage
                     If m_fileStreamWriter IsNot Nothing Then
                         m_fileStreamWriter.Flush()
                     End If
-                    Diagnostics.Process.Start(String.Concat(filePath, Resources.formelvia32csv))
+                    Diagnostics.Process.Start(String.Concat(filePath, My.Resources.formelvia32csv))
                 End If
             End If
         Catch ex As Exception
             ' Failures are only logged; the user gets no message.
-            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.ApplicationName, Resources.ExportToCsvMessage, ex)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.ApplicationName, My.Resources.ExportToCsvMessage, ex)
         Finally
             If strData IsNot Nothing Then
                 strData.Close()
@@ -710,14 +710,14 @@ Public Class MetadataFilePage
         Dim m_fileStreamWriter As BinaryWriter = Nothing
 
         Dim filePath As String = Nothing
-        Dim dateTimeFormat As String = Resources.DateTimeFormat
+        Dim dateTimeFormat As String = My.Resources.DateTimeFormat
 
         Try
             'GET THE TEMP PATH
-            filePath = IO.Path.Combine(Contracts.AppPaths.TemporaryFolderPath(), Date.Now.ToString(dateTimeFormat))
+            filePath = System.IO.Path.Combine(Contracts.AppPaths.TemporaryFolderPath(), Date.Now.ToString(dateTimeFormat))
             If CType(taskSettings, Contracts.ITaskSettings).GetTaskType() = Forms Then
                 'READ FROM THE RESOURCE
-                strData = Assembly.GetExecutingAssembly().GetManifestResourceStream(Resources.forms31xls)
+                strData = Assembly.GetExecutingAssembly().GetManifestResourceStream(My.Resources.forms31xls)
                 'CHECK WHETHER THE STREAM IS AVAILABLE OR NOT
                 If strData IsNot Nothing Then
                     'CHECK WHETHER THE DIRECTORY EXISTS OR NOT
@@ -726,7 +726,7 @@ Public Class MetadataFilePage
                         Directory.CreateDirectory(filePath)
                     End If
                     'CREATE THE EXCEL FILE 
-                    bf = New FileStream(String.Concat(filePath, Resources.formelvia31xls), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                    bf = New FileStream(String.Concat(filePath, My.Resources.formelvia31xls), FileMode.OpenOrCreate, FileAccess.ReadWrite)
                     m_fileStreamWriter = New BinaryWriter(bf)
                     If m_fileStreamWriter IsNot Nothing Then
                         ' bytes(4096) declares an upper bound, so the buffer holds 4097 bytes.
@@ -747,11 +747,11 @@ Public Class MetadataFilePage
                     End If
                     ' Process.Start on a file path opens it with the program registered for its
                     ' extension.
-                    Diagnostics.Process.Start(String.Concat(filePath, Resources.formelvia31xls))
+                    Diagnostics.Process.Start(String.Concat(filePath, My.Resources.formelvia31xls))
                 End If
             Else
                 'READ FROM THE RESOURCE
-                strData = Assembly.GetExecutingAssembly().GetManifestResourceStream(Resources.forms32xls)
+                strData = Assembly.GetExecutingAssembly().GetManifestResourceStream(My.Resources.forms32xls)
                 'CHECK WHETHER THE STREAM IS AVAILABLE OR NOT
                 If strData IsNot Nothing Then
                     'CHECK WHETHER THE DIRECTORY EXISTS OR NOT
@@ -760,7 +760,7 @@ Public Class MetadataFilePage
                         Directory.CreateDirectory(filePath)
                     End If
                     'CREATE THE EXCEL FILE 
-                    bf = New FileStream(String.Concat(filePath, Resources.formelvia32xls), FileMode.OpenOrCreate, FileAccess.ReadWrite)
+                    bf = New FileStream(String.Concat(filePath, My.Resources.formelvia32xls), FileMode.OpenOrCreate, FileAccess.ReadWrite)
                     m_fileStreamWriter = New BinaryWriter(bf)
                     If m_fileStreamWriter IsNot Nothing Then
                         Dim bytes(4096) As Byte
@@ -774,11 +774,11 @@ Public Class MetadataFilePage
                     If m_fileStreamWriter IsNot Nothing Then
                         m_fileStreamWriter.Flush()
                     End If
-                    Diagnostics.Process.Start(String.Concat(filePath, Resources.formelvia32xls))
+                    Diagnostics.Process.Start(String.Concat(filePath, My.Resources.formelvia32xls))
                 End If
             End If
         Catch ex As Exception
-            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.ApplicationName, Resources.ExportToCsvMessage, ex)
+            Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(My.Resources.ApplicationName, My.Resources.ExportToCsvMessage, ex)
         Finally
             If strData IsNot Nothing Then
                 strData.Close()
