@@ -51,7 +51,8 @@ Namespace My.Resources
             Return NameOf([FailSafe_Import_Settings_Label_Text])
         End Function
         Public Shared Function [FileSelector_Filter_Command](ParamArray args As Object()) As String
-            Return NameOf([FileSelector_Filter_Command])
+            ' A file dialog's filter (MetadataFillInPage's designer): its name as a valid filter.
+            Return NameOf([FileSelector_Filter_Command]) & "|*.*"
         End Function
         Public Shared Function [File__Label_Text](ParamArray args As Object()) As String
             Return NameOf([File__Label_Text])

@@ -39,7 +39,7 @@ namespace Contracts
 
 namespace Contracts
 {
-    /// <summary>What 027's credentials and check pages (App/Scheduling/CredentialsView, CredentialsWizardView, ActivityView, MetadataFilePage) ask of AppPaths.</summary>
+    /// <summary>What 027's credentials and check pages (App/Scheduling/CredentialsView, CredentialsWizardView, ActivityView, MetadataFilePage, MetadataFillInPage) ask of AppPaths.</summary>
     public partial class AppPaths
     {
         /// <summary>Splits an account (DOMAIN\user or user@domain) into its user and domain names (016's task manager).</summary>
@@ -58,6 +58,17 @@ namespace Contracts
         public static string TemporaryFolderPath()
         {
             return Pelvera.DMS.TaskManager.TempFolderPath;
+        }
+
+        /// <summary>The same folders under MetadataFillInPage's names.</summary>
+        public static string TempDirectoryLocation
+        {
+            get { return TemporaryFolderPath(); }
+        }
+
+        public static string ExecutionLocation
+        {
+            get { return ApplicationPath(); }
         }
 
         /// <summary>The program's folder.</summary>

@@ -11,7 +11,7 @@ Partial Friend Class MetadataFillInPage
     ''' <summary>
     ''' Reloaded from the wizard on every UpdateView. Update writes the page state back into it.
     ''' </summary>
-    Dim importJob As Pelvera.DocKIT.Importing.TaskSettings
+    Dim importJob As App2.TaskSettings2
     Dim taskTypeValue As String
     Private isLoaded As Boolean = False
     Private WithEvents processStatusHost As ProcessStatusUpdater = New ProcessStatusUpdater(False)
@@ -407,15 +407,15 @@ Partial Friend Class MetadataFillInPage
         Dim writer As System.IO.StreamWriter = Nothing
         Try
             ' The folder name is the current time formatted with Constants.FolderNameFormat.
-            filePath = IO.Path.Combine(Contracts.AppPaths.TempDirectoryLocation, DateTime.Now.ToString(fileNameFormat))
+            filePath = System.IO.Path.Combine(Contracts.AppPaths.TempDirectoryLocation, DateTime.Now.ToString(fileNameFormat))
             If CType(importJob, Contracts.ITaskSettings).ImportFileType = ImportFileType.Excel Then
                 streamInput = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("ImportingSample.csv")
                 If (Not streamInput Is Nothing) Then
-                    If Not IO.Directory.Exists(filePath) Then
-                        IO.Directory.CreateDirectory(filePath)
+                    If Not System.IO.Directory.Exists(filePath) Then
+                        System.IO.Directory.CreateDirectory(filePath)
                     End If
-                    outputStream = New IO.FileStream(filePath + "" + "Import_Sample_for_Excel_to_Choice.csv", IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite)
-                    inputReader = New IO.StreamReader(streamInput)
+                    outputStream = New System.IO.FileStream(filePath + "" + "Import_Sample_for_Excel_to_Choice.csv", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
+                    inputReader = New System.IO.StreamReader(streamInput)
                     inputContent = inputReader.ReadToEnd()
                     writer = New System.IO.StreamWriter(outputStream)
                     writer.Write(inputContent)
@@ -427,11 +427,11 @@ Partial Friend Class MetadataFillInPage
             Else
                 streamInput = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("ImportingSample1.csv")
                 If (Not streamInput Is Nothing) Then
-                    If Not IO.Directory.Exists(filePath) Then
-                        IO.Directory.CreateDirectory(filePath)
+                    If Not System.IO.Directory.Exists(filePath) Then
+                        System.IO.Directory.CreateDirectory(filePath)
                     End If
-                    outputStream = New IO.FileStream(filePath + "" + "Import_Sample.csv", IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite)
-                    inputReader = New IO.StreamReader(streamInput)
+                    outputStream = New System.IO.FileStream(filePath + "" + "Import_Sample.csv", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
+                    inputReader = New System.IO.StreamReader(streamInput)
                     inputContent = inputReader.ReadToEnd()
                     writer = New System.IO.StreamWriter(outputStream)
                     writer.Write(inputContent)
@@ -478,15 +478,15 @@ Partial Friend Class MetadataFillInPage
         Dim fileNameFormat As String = Constants.FolderNameFormat
         Dim writer As System.IO.BinaryWriter = Nothing
         Try
-            filePath = IO.Path.Combine(Contracts.AppPaths.TempDirectoryLocation, DateTime.Now.ToString(fileNameFormat))
+            filePath = System.IO.Path.Combine(Contracts.AppPaths.TempDirectoryLocation, DateTime.Now.ToString(fileNameFormat))
             If CType(importJob, Contracts.ITaskSettings).ImportFileType = ImportFileType.Excel Then
                 streamInput = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("ImportingSample.xlsx")
                 If (Not streamInput Is Nothing) Then
-                    If Not IO.Directory.Exists(filePath) Then
-                        IO.Directory.CreateDirectory(filePath)
+                    If Not System.IO.Directory.Exists(filePath) Then
+                        System.IO.Directory.CreateDirectory(filePath)
                     End If
-                    outputStream = New IO.FileStream(filePath + "" + "Import_Sample_for_Excel_to_Choice.xlsx", IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite)
-                    writer = New IO.BinaryWriter(outputStream)
+                    outputStream = New System.IO.FileStream(filePath + "" + "Import_Sample_for_Excel_to_Choice.xlsx", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
+                    writer = New System.IO.BinaryWriter(outputStream)
                     If Not writer Is Nothing Then
                         Dim chunk As Byte() = New Byte(4096) {}
                         Dim bytesRead As Integer = streamInput.Read(chunk, 0, chunk.Length)
@@ -507,11 +507,11 @@ Partial Friend Class MetadataFillInPage
             Else
                 streamInput = Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("ImportingSample.xlsx")
                 If (Not streamInput Is Nothing) Then
-                    If Not IO.Directory.Exists(filePath) Then
-                        IO.Directory.CreateDirectory(filePath)
+                    If Not System.IO.Directory.Exists(filePath) Then
+                        System.IO.Directory.CreateDirectory(filePath)
                     End If
-                    outputStream = New IO.FileStream(filePath + "" + "Import_Sample.xlsx", IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite)
-                    writer = New IO.BinaryWriter(outputStream)
+                    outputStream = New System.IO.FileStream(filePath + "" + "Import_Sample.xlsx", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
+                    writer = New System.IO.BinaryWriter(outputStream)
                     If Not writer Is Nothing Then
                         ' New Byte(4096) declares an upper bound of 4096, so the buffer holds 4097
                         ' bytes. Read is given chunk.Length, so the whole buffer is used.

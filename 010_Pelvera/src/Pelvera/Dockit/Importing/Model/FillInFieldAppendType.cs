@@ -10,6 +10,10 @@ namespace Pelvera.Dockit.Importing.Model
 		// 027's task page (App/Credentials/FillInFieldPage) names its three append radios' values so, in their order.
 		Overwrite = AlwaysAddNewValues,
 		Append = DoNotAddNewValues,
-		Pivot = UseSharePointDefault
+		Pivot = UseSharePointDefault,
+		// 027's App/Scheduling MetadataFillInPage names the three choices so (its new-values-for-choice options).
+		NotAddNewValues = DoNotAddNewValues,
+		AddNewValuesRegardlessOfSomeSettings = AlwaysAddNewValues,
+		AddNewValuesOnlyIfFillInChoiceEnabled = UseSharePointDefault
 	}
 }
