@@ -39,13 +39,54 @@ namespace Contracts
 
 namespace Contracts
 {
-    /// <summary>What 027's credentials page (App/Scheduling/CredentialsView) asks of AppPaths.</summary>
+    /// <summary>What 027's credentials and check pages (App/Scheduling/CredentialsView, CredentialsWizardView, ActivityView, MetadataFilePage, MetadataFillInPage) ask of AppPaths.</summary>
     public partial class AppPaths
     {
         /// <summary>Splits an account (DOMAIN\user or user@domain) into its user and domain names (016's task manager).</summary>
         public static bool ParseProfile(string account, ref string userName, ref string domainName)
         {
             return Pelvera.DMS.TaskManager.GetUserAndDomainName(account, ref userName, ref domainName);
+        }
+
+        /// <summary>The folder of the tasks' activity logs (027's ActivityView): the task manager's history folder.</summary>
+        public static string GetLogFolderPath()
+        {
+            return Pelvera.DMS.TaskManager.TaskHistoryFolderPath;
+        }
+
+        /// <summary>The folder MetadataFilePage writes its sample metadata files to (the task manager's temporary folder).</summary>
+        public static string TemporaryFolderPath()
+        {
+            return Pelvera.DMS.TaskManager.TempFolderPath;
+        }
+
+        /// <summary>The same folders under MetadataFillInPage's names.</summary>
+        public static string TempDirectoryLocation
+        {
+            get { return TemporaryFolderPath(); }
+        }
+
+        public static string ExecutionLocation
+        {
+            get { return ApplicationPath(); }
+        }
+
+        /// <summary>The program's folder.</summary>
+        public static string ApplicationPath()
+        {
+            return System.AppDomain.CurrentDomain.BaseDirectory;
+        }
+
+        /// <summary>The same split under the name the OneDrive credentials page (CredentialsWizardView) calls.</summary>
+        public static bool SplitUserName(string account, ref string userName, ref string domainName)
+        {
+            return ParseProfile(account, ref userName, ref domainName);
+        }
+
+        /// <summary>The address part of the site health service's named pipe (a hidden string: its own name).</summary>
+        public static string GetNamedPipeAddress()
+        {
+            return nameof(GetNamedPipeAddress);
         }
 
         /// <summary>The name the web application check service is reached under (a hidden string: its own name).</summary>
