@@ -8,7 +8,7 @@ Namespace Contracts
     ''' taken with a handle ends with IntPtr.Zero; the Fill sizing that locks the grid ends with the sizing that
     ''' unlocks it.
     ''' </summary>
-    Public NotInheritable Class GridHelper
+    Partial Public NotInheritable Class GridHelper
 
         Private Sub New()
         End Sub
@@ -48,7 +48,7 @@ Namespace Contracts
     ''' The OLE DB connection string of an activity-log file, as the results form calls it: 010's
     ''' Contracts.ConnectionStringHelper (the table name to read comes back in the second argument).
     ''' </summary>
-    Public NotInheritable Class ConnectionStringBuilder
+    Partial Public NotInheritable Class ConnectionStringBuilder
 
         Private Sub New()
         End Sub

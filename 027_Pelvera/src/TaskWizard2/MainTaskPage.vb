@@ -7,7 +7,7 @@ Namespace TaskWizard2
 ''' </summary>
 Friend Class MainTaskPage
     Inherits AppEnvironmentHost.IWizardPageNavigator
-    Implements ImportModel.ITaskSettingsOwner' [waits on an App/Filters page, not built yet] , ActivityExport.IImportView
+    Implements ImportModel.ITaskSettingsOwner, ActivityExport.IImportView
 
     Private _taskSettings As ImportModel.ContentSource
     Private _taskPage As TaskPage
@@ -68,6 +68,6 @@ Friend Class MainTaskPage
         End Set
     End Property
 
-    ' [waits on an App/Filters page, not built yet] Public Property Web As SiteDataResult Implements ActivityExport.IImportView.Web
+    Public Property Web As SiteDataResult Implements ActivityExport.IImportView.Web
 End Class
 End Namespace

@@ -13,7 +13,7 @@ Friend Class ServerTaskPage
     Private _filterPage As AdvancedFilterPage
     Private _settingsPage As SettingsPage
     Private _resultPage As ResultPage
-    ' [waits on an App/Filters page, not built yet] Private _excelMetadataPage As ExcelMetadataPage
+    Private _excelMetadataPage As ExcelMetadataPage
     ' [waits on an App/Filters page, not built yet] Private _columnMappingPage As ColumnMappingPage
 
     Friend Sub New(ByVal settings As ImportModel.ContentSource)
@@ -21,7 +21,7 @@ Friend Class ServerTaskPage
     End Sub
 
     Public Overrides Sub Initialize()
-        ' [waits on an App/Filters page, not built yet] _excelMetadataPage = New ExcelMetadataPage(False, TaskWizard.UiText.flp())
+        _excelMetadataPage = New ExcelMetadataPage(False, TaskWizard.UiText.flp())
         _filterPage = New AdvancedFilterPage()
         _settingsPage = New SettingsPage(_taskSettings)
         _taskPage = New TaskPage(True, False)
@@ -29,7 +29,7 @@ Friend Class ServerTaskPage
         _resultPage = New ResultPage(_taskSettings)
 
         AddPage(New DescriptionForm())
-        ' [waits on an App/Filters page, not built yet] AddPage(_excelMetadataPage)
+        AddPage(_excelMetadataPage)
         AddPage(_taskPage)
         ' [waits on an App/Filters page, not built yet] AddPage(_columnMappingPage)
         AddPage(_resultPage)
@@ -48,9 +48,9 @@ Friend Class ServerTaskPage
             Me._settingsPage.Dirty(True)
         ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ColumnMappingPage Then
             ' [waits on an App/Filters page, not built yet] Me._resultPage.Dirty(True)
-        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ExcelMetadataPage Then
-            ' [waits on an App/Filters page, not built yet] Me._settingsPage.Dirty(True)
-            ' [waits on an App/Filters page, not built yet] Me._taskPage.Dirty(True)
+        ElseIf TypeOf page Is ExcelMetadataPage Then
+            Me._settingsPage.Dirty(True)
+            Me._taskPage.Dirty(True)
         Else
             ' Any other page, including the confirm, options, filter and settings pages, marks the
             ' task page dirty.
