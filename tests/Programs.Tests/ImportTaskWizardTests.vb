@@ -100,6 +100,12 @@ Public Class ImportTaskWizardTests
                     CType(Find(wizard, "Finish_Button"), Button).PerformClick()
                 End If
             End Sub
+        ' Messages an earlier test's windows left in the queue (a close of the active window) are handled first.
+        Dim settled As DateTime = DateTime.Now.AddMilliseconds(500)
+        While DateTime.Now < settled
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
         fileDialogTimer.Start()
         wizardTimer.Start()
         Try
@@ -155,15 +161,15 @@ Public Class ImportTaskWizardTests
 
     <Fact>
     Public Sub EditedTaskSavesThePermissionOptionsOfItsResultPage()
-        ' The server task's navigator (ServerTaskPage) shows the permissions page (ResultPage); it is enabled for a task
-        ' with a permissions template.
-        Const ServerTaskType As String = "SourceADMutiple"
-        Dim task As New ImportModel.ContentSource(String.Empty, ServerTaskType)
+        ' The main task's navigator (MainTaskPage) shows the permissions page (ResultPage); it is enabled for a task with
+        ' a permissions template.
+        Const MainTaskType As String = "SourceADSingle"
+        Dim task As New ImportModel.ContentSource(String.Empty, MainTaskType)
         task.TaskName = "Contracts"
         task.MetadataFileName = _metadataFile.ToLower()
         task.PermissionsMappingOptions.PermissionsTemplateName = "Default"
         task.Save()
-        Dim configurator As New TaskWizard.TaskConfigurator With {.TaskName = "Contracts", .TaskType = ServerTaskType, .ApplicationPath = _root}
+        Dim configurator As New TaskWizard.TaskConfigurator With {.TaskName = "Contracts", .TaskType = MainTaskType, .ApplicationPath = _root}
         Dim pages As New List(Of String)
 
         Dim result As DialogResult = DriveWizard(configurator,
@@ -177,7 +183,7 @@ Public Class ImportTaskWizardTests
 
         Assert.Equal(DialogResult.OK, result)
         Assert.Contains("PermissionsPage", pages)
-        Dim saved As PermissionsMappingOptions = New ImportModel.ContentSource("Contracts", ServerTaskType).PermissionsMappingOptions
+        Dim saved As PermissionsMappingOptions = New ImportModel.ContentSource("Contracts", MainTaskType).PermissionsMappingOptions
         Assert.Equal(NTFSMappingOptions.MigrateNTFSPermissionFromSourceToDestinationRootFolder, saved.NTFSPermissionsMappingOptions)
         Assert.Equal(GrantPermissionsOption.GrantPermissionsToSourceUsers, saved.GrantUserPermissions)
         Assert.Equal(PermissionsExistingOptions.ReplaceExistingPermissionsWithSource, saved.PermissionsExistingOptions)

@@ -7,6 +7,13 @@
 '   page loaded them (020's MetadataFileHelper); FilterBuilding.FilterQuoter/FilterEscaper = a quoted value and a value
 '   with the filter wildcards escaped (DataTable filter syntax, as jDxyR.FilterQuoter quotes); TextUtility.
 '   CountOccurrences; the page base's HighlightControl (focus and select the control) and SetDescriptionVisible.
+' - ImportSourcePage (the source file page: an Excel or crawler file, its sheet, its columns; its twin in TaskWizard2 is
+'   ExcelMetadataPage): SourceModels.ImportWizard.GetImportManager = the wizard's import, an ApplicationHost.Document
+'   whose LoadSettings.ExcelPath/SheetName are its task's metadata file and sheet (when it is a task's); the other
+'   settings (default update source, site credential choice, load option) kept on it; ReadExcel = the document's
+'   LoadData with the rows counted (020's MetadataFileHelper); the preview and details dialogs as FillInFieldPage's;
+'   ProfileStore.Contains/Add/GetSiteUrls (016's profile store, profiles named by site); the page's SetChanged,
+'   ShowError/ClearError at a control (the page base's message and error mark); GridPaintSuspender.SetTarget (the lock).
 Imports System.Collections.ObjectModel
 
 Namespace SourceModels
@@ -169,6 +176,220 @@ Namespace App.Credentials
         End Sub
 
         Private Property DescriptionVisible As Boolean
+
+    End Class
+
+End Namespace
+
+Namespace SourceModels
+
+    ''' <summary>The wizard of an import page set: its import (ImportSourcePage).</summary>
+    Public Interface ImportWizard
+        Function GetImportManager() As ImportManager
+    End Interface
+
+    ''' <summary>An import's source: a file (Excel, or a crawler's export) and how it loads, over a task's metadata file
+    ''' when the import is a task's.</summary>
+    Public Class ImportManager
+        Inherits ApplicationHost.Document
+
+        Private ReadOnly _loadSettings As ImportLoadSettings
+        Private ReadOnly _defaultUpdateSettings As New ImportDefaultSettings()
+        Private ReadOnly _propertydisp As New ImportSiteSettings()
+
+        Public Sub New()
+            _loadSettings = New ImportLoadSettings(Nothing)
+        End Sub
+
+        Public Sub New(ByVal task As ImportModel.ContentSource)
+            _loadSettings = New ImportLoadSettings(task)
+        End Sub
+
+        Public ReadOnly Property LoadSettings As ImportLoadSettings
+            Get
+                Return _loadSettings
+            End Get
+        End Property
+
+        Public ReadOnly Property DefaultUpdateSettings As ImportDefaultSettings
+            Get
+                Return _defaultUpdateSettings
+            End Get
+        End Property
+
+        Public ReadOnly Property Propertydisp As ImportSiteSettings
+            Get
+                Return _propertydisp
+            End Get
+        End Property
+
+        Public Property LoadOption As String = String.Empty
+        Public Property IsLoadUpdate As Boolean
+        Public Property IsContinueImport As Boolean
+        Public Property SourceType As String = String.Empty
+        Public Property FilePathField As String = String.Empty
+
+        ''' <summary>Reads the file's sheet and counts its rows; throws with the reader's message when it can't.</summary>
+        Public Function ReadExcel(ByVal filePath As String, ByVal sheetName As String, ByRef rowCount As Long) As Boolean
+            Dim loaded As Boolean = LoadData(filePath, sheetName)
+            rowCount = DocumentTools.MetadataFileHelper.RowCount
+            Return loaded
+        End Function
+
+        Public Sub SetFilePath(ByVal filePath As String)
+            SetFileName(filePath)
+        End Sub
+
+        Public Sub SetSheetName(ByVal sheetName As String)
+            SetListName(sheetName)
+        End Sub
+
+        ''' <summary>The rows read last.</summary>
+        Public ReadOnly Property Table As DataTable
+            Get
+                Return GetData()
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The file an import loads: for a task, its metadata file and sheet.</summary>
+    Public Class ImportLoadSettings
+        Private ReadOnly _task As ImportModel.ContentSource
+        Private _excelPath As String = String.Empty
+        Private _sheetName As String = String.Empty
+
+        Public Sub New(ByVal task As ImportModel.ContentSource)
+            _task = task
+        End Sub
+
+        Public Property ExcelPath As String
+            Get
+                If _task IsNot Nothing Then Return If(_task.MetadataFileName, String.Empty)
+                Return _excelPath
+            End Get
+            Set(ByVal value As String)
+                If _task IsNot Nothing Then _task.MetadataFileName = value Else _excelPath = value
+            End Set
+        End Property
+
+        Public Property SheetName As String
+            Get
+                If _task IsNot Nothing Then Return If(_task.MetadataSheetName, String.Empty)
+                Return _sheetName
+            End Get
+            Set(ByVal value As String)
+                If _task IsNot Nothing Then _task.MetadataSheetName = value Else _sheetName = value
+            End Set
+        End Property
+
+        ''' <summary>The number format chosen for the file's values.</summary>
+        Public Property ViewName As String = String.Empty
+        ''' <summary>The date format chosen for the file's values.</summary>
+        Public Property WSSName As String = String.Empty
+    End Class
+
+    ''' <summary>The default source of an update import.</summary>
+    Public Class ImportDefaultSettings
+        Public Property DefaultValue As String = String.Empty
+        Public Property SheetName As String = String.Empty
+    End Class
+
+    ''' <summary>The site an import's source was read from, and the account used for it.</summary>
+    Public Class ImportSiteSettings
+        Public Property UseCurrentUserCredential As Boolean = True
+        Public Property SPUrlSelected As String = String.Empty
+        Public Property MultiSiteSelected As Boolean
+    End Class
+
+End Namespace
+
+Namespace ApplicationHost
+
+    Partial Public Class ProfileStore
+
+        ''' <summary>The sites a profile is stored for (profiles are named by site).</summary>
+        Public Shared Function GetSiteUrls() As String()
+            Return GetProfiles()
+        End Function
+
+        Public Shared Function Contains(ByVal siteUrl As String) As Boolean
+            Return IsProfileExists(siteUrl)
+        End Function
+
+        Public Shared Function Add(ByVal siteUrl As String, ByVal password As String) As Boolean
+            Return AddProfile(siteUrl, password)
+        End Function
+
+    End Class
+
+    Partial Public NotInheritable Class GridPaintSuspender
+
+        ''' <summary>Locks painting of a window; IntPtr.Zero ends the lock.</summary>
+        Public Shared Sub SetTarget(ByVal handle As IntPtr)
+            Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Sub
+
+    End Class
+
+    Partial Public NotInheritable Class AppDirectories
+
+        Public Shared Function StartupFolder() As String
+            Return System.Windows.Forms.Application.StartupPath
+        End Function
+
+        ''' <summary>Where the program's help is (its help folder; the page adds the topic).</summary>
+        Public Shared Function HelpFilePath() As String
+            Return HelpDirectory()
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace Dialogs
+
+    Partial Friend Class ImportPreviewDialog
+
+        ''' <summary>The import whose source the preview shows.</summary>
+        Public Property ImportManager As SourceModels.ImportManager
+            Get
+                Return TryCast(Data, SourceModels.ImportManager)
+            End Get
+            Set(ByVal value As SourceModels.ImportManager)
+                Data = value
+            End Set
+        End Property
+
+        ''' <summary>The rows of the source, as its page counted them.</summary>
+        Public Property RowCount As Long
+            Get
+                Return CLng(MyBase.RecordCount)
+            End Get
+            Set(ByVal value As Long)
+                MyBase.RecordCount = value
+            End Set
+        End Property
+
+    End Class
+
+End Namespace
+
+Namespace App.Credentials
+
+    Partial Class ImportSourcePage
+
+        Private Sub SetChanged(ByVal changed As Boolean)
+            SetDirty(changed)
+        End Sub
+
+        ''' <summary>Shows a message at a control (the page base's message and error mark).</summary>
+        Private Overloads Sub ShowError(ByVal target As Control, ByVal message As String)
+            ShowMessage(target, message)
+        End Sub
+
+        Private Overloads Sub ClearError(ByVal target As Control)
+            ClearError()
+        End Sub
 
     End Class
 

@@ -84,6 +84,8 @@ Namespace Pelvera.Windows.Application.UI
         MultipleThread = CreateNewThreadEverytime
         ' 027's ImportForm runs its listings and its Add/Remove all/OK/Cancel work so (a new thread).
         SingleThreadedApartment = CreateNewThreadEverytime
+        ' 027's App/Credentials ImportSourcePage loads its source file so, the status dialog shown (a new thread).
+        WithWaitDialog = CreateNewThreadEverytime
     End Enum
 
 End Namespace
