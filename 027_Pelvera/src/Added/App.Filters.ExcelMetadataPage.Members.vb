@@ -62,12 +62,14 @@ Namespace ImportModel
         Private Sub New()
         End Sub
 
-        ''' <summary>None, or the page's move choices in the order of its combo (option = index + 1).</summary>
+        ''' <summary>None, or the pages' move choices in the order of their combos (option = index + 1).</summary>
         Public Enum MoveOptions
             None = 0
             MetadataFile = 1
             MetadataAndSourceFile = 2
             MetadataAndSourceFileRootFolder = 3
+            ' The items page's (App/Filters/MoveFilesPage) name of the first move option, its default.
+            FilesShortcutsCurrentFolder = MetadataFile
         End Enum
     End Class
 

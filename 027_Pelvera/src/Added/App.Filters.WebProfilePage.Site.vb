@@ -17,12 +17,13 @@ Namespace ImportModel
             End Get
         End Property
 
+        ''' <summary>The site's URL as the page verified it; empty (an edited task's URL not checked again) keeps it.</summary>
         Public Property RelativeURL As String
             Get
                 Return _task.Site.URL
             End Get
             Set(ByVal value As String)
-                _task.Site.URL = value
+                If Not String.IsNullOrEmpty(value) Then _task.Site.URL = value
             End Set
         End Property
 

@@ -5,7 +5,7 @@ Class MoveFilesPage
 #Region "Private Declarations"
 
     Dim isNewTask As Boolean = False
-    Dim tasksettings As ImportModel.ImportTaskSettings
+    Dim tasksettings As ImportModel.ContentSource
     Dim ismove As Boolean = False
     Dim isDeleteIfAlreadyExists As Boolean = False
     Dim moveoption As ImportModel.FileMoveConstants.MoveOptions = ImportModel.FileMoveConstants.MoveOptions.FilesShortcutsCurrentFolder
@@ -16,7 +16,7 @@ Class MoveFilesPage
     Dim showFolderdialog As New SharePointConnection.ImportForm()
     Dim WebBase As ActivityExport.IImportView
     Dim SelectedWeb As SharePointClientHost.SharePointConnection2
-    Dim webCredentialSelected As Credentials.SiteCredential
+    Dim webCredentialSelected As Net.ICredentials
 
 #End Region
 
