@@ -2,6 +2,10 @@ Imports System.Reflection
 Imports Pelvera.DocKIT.AllList.Updating.Schema
 Imports Pelvera.Windows.Application.Data
 Imports Pelvera.Windows.Application.Logging
+Imports Pelvera.Windows.Application.UI
+Imports Pelvera.DocKIT.AllList.Updating.Model
+Imports Pelvera.Dockit.AllList.UIManagement.Wizards
+Imports Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews
 
 ''' <summary>
 ''' The list updater's jobs through the screens that its start (starts/ListUpdater) opens, behind its licence check
@@ -64,6 +68,61 @@ Public Class UpdaterJobsTests
         Finally
             ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
             ErrorLog.ActiveErrorLogWriter = Nothing
+            Try
+                Directory.Delete(root, True)
+            Catch
+            End Try
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job 6, a schedule: the library wizard for a new task, on its last page (the task settings), with a daily
+    ''' schedule; Finish saves the task as scheduled and hands the schedule to the scheduler (its stand-in keeps the job).
+    ''' </summary>
+    <Fact>
+    Public Sub LibraryWizardsSettingsPageSchedulesTheTaskDaily()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "allListSchedule_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(root)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", root)
+        Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Path.Combine(root, "Scheduler"))
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = root
+        Dim ticks As Integer = 0
+        Try
+            Using timer As New Timer()
+                timer.Interval = 300
+                AddHandler timer.Tick, Sub()
+                                           Dim wizard As TaskWizardForm = Application.OpenForms.OfType(Of TaskWizardForm)().FirstOrDefault()
+                                           If wizard Is Nothing Then Return
+                                           ticks += 1
+                                           Select Case ticks
+                                               Case 1
+                                                   DirectCast(wizard.Navigator, INavigator).ActivateView("SettingsView")
+                                               Case 2
+                                                   Dim page As TaskSettingsView = wizard.Controls.Find("ContainerPanel", True).Single().Controls.OfType(Of TaskSettingsView)().Single()
+                                                   page.txtExportTaskName.Text = "DailyUpdate"
+                                                   page.optCreateSchedule.Checked = True
+                                                   ' The first kind of schedule, daily, every day.
+                                                   page.cmbScheduledTask.SelectedIndex = 0
+                                               Case 3
+                                                   DirectCast(wizard.Controls.Find("FinishButton", True).Single(), Button).PerformClick()
+                                               Case 10
+                                                   wizard.DialogResult = DialogResult.Cancel
+                                           End Select
+                                       End Sub
+                timer.Start()
+                Assert.True(ListUpdater.Startup.Run({"DailyUpdate", "LibraryTaskTypeName", "Update"}))
+                timer.Stop()
+            End Using
+            Assert.True(TaskSettings.CreateInstance("DailyUpdate", "LibraryTaskTypeName").IsScheduleTask)
+            Dim job As XElement = XDocument.Load(Directory.GetFiles(Path.Combine(root, "Scheduler")).Single()).Root.Elements("Job").Single()
+            Assert.Equal("DailyUpdate", job.Attribute("Name").Value)
+            Assert.Equal("0", job.Element("Trigger").Attribute("Type").Value)
+            Assert.Equal("1", job.Element("Trigger").Attribute("Interval").Value)
+        Finally
+            ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+            ErrorLog.ActiveErrorLogWriter = Nothing
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
+            Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
             Try
                 Directory.Delete(root, True)
             Catch
