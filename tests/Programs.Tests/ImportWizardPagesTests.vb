@@ -14,7 +14,7 @@ Public Class ImportWizardPagesTests
     ''' <summary>A navigator of the wizard's frame holding the task, as the TaskWizard2 navigators are.</summary>
     Private NotInheritable Class PageNavigator
         Inherits AppEnvironmentHost.IWizardPageNavigator
-        Implements ImportModel.ITaskSettingsOwner
+        Implements ImportModel.ITaskSettingsOwner, ActivityExport.IImportView
 
         Private ReadOnly _pages As WizardFramework.WizardPageBase()
 
@@ -30,6 +30,8 @@ Public Class ImportWizardPagesTests
         End Sub
 
         Public Property Tasksettings As ImportModel.ContentSource Implements ImportModel.ITaskSettingsReceiver.Tasksettings
+
+        Public Property Web As Global.__n9571a7e38acef1757c493517.SiteDataResult Implements ActivityExport.IImportView.Web
     End Class
 
     Public Sub New()
@@ -83,6 +85,45 @@ Public Class ImportWizardPagesTests
         Application.DoEvents()
         Return host
     End Function
+
+    ''' <summary>
+    ''' Shows the navigator's first page in TaskWizardForm's page panel, the form a wizard opened for an existing task
+    ''' (TaskConfigurator, not a new task) – the form the destination page reads its session and credential from.
+    ''' </summary>
+    Private Shared Function ShowInTaskWizardForm(ByVal navigator As PageNavigator) As TaskWizard.TaskWizardForm
+        Dim form As New TaskWizard.TaskWizardForm()
+        form.WizardBaseObject = New TaskWizard.TaskConfigurator() With {.ISNewTask = False}
+        navigator.Initialize()
+        navigator.PopulatePageContainerPanelControls(Field(Of Panel)(form, "WizardPageContainerPanel"))
+        Application.DoEvents()
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' Job 1/2, the destination (MainTaskPage's site page) of an edited task: it shows the task's site and its sign-in
+    ''' (the logged-on user), and Next, with nothing changed, keeps the site as it was and hands the wizard's form the
+    ''' logged-on user's credential.
+    ''' </summary>
+    <Fact>
+    Public Sub SitePageKeepsAnEditedTasksSite()
+        Dim siteUrl As String = "http://127.0.0.1:9/sites/importer"
+        Dim task As New ImportModel.ContentSource("", TaskTypes.MigrationTask)
+        task.Site.URL = siteUrl
+        task.Site.UseCurrentlyLoggedOnUser = True
+
+        Dim page As New App.Filters.WebProfilePage()
+        Dim navigator As New PageNavigator(task, page, New App.Filters.SettingsPage(task))
+        Using form As TaskWizard.TaskWizardForm = ShowInTaskWizardForm(navigator)
+            Assert.Equal(siteUrl, Field(Of ComboBox)(page, "URLComboBox").Text)
+            Assert.Equal(Environment.UserDomainName & "\" & Environment.UserName, Field(Of ComboBox)(page, "ProfileList").Text)
+            Assert.True(navigator.Navigate(Pelvera.DocKIT.PageNavigation.Next))
+            Assert.Same(System.Net.CredentialCache.DefaultNetworkCredentials, form.Credential)
+        End Using
+
+        Assert.Equal(siteUrl, task.Site.URL)
+        Assert.True(task.Site.UseCurrentlyLoggedOnUser)
+        Assert.False(task.Site.SaveCredentials)
+    End Sub
 
     ''' <summary>
     ''' Job 1, a metadata-file task: the metadata page (DynamicTaskPage's first page) reads the task's metadata file,
