@@ -4,7 +4,7 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' Job 4 of the importer UI (issue 17) through 006's windows: viewing a run opens 027's activity-log dialog with
-' 027's viewers - the task manager (Tasks.MainForm) with ActivityExport.ActivityLogExporter, whose report page reads
+' 027's viewers - the task manager (Tasks.MainForm) with MappingWizard.ActivityLogExporter, whose summary page reads
 ' the run's activity log; the run history window (ActivityLogViewer.ActivityLogViewerForm) with
 ' ActivityExport.ActivityLogView, whose first page reports the run's task history.
 Public Class ActivityViewerJoinTests
@@ -14,25 +14,26 @@ Public Class ActivityViewerJoinTests
         writer.ErrorLogPath = IO.Path.GetTempPath()
     End Sub
 
-    ''' <summary>The run's folder with an activity log of two tasks (the log's names are the string table's placeholders).</summary>
+    ''' <summary>The run's folder with an activity log of three libraries (the log's names are the string table's placeholders).</summary>
     Private Shared Function NewRunFolder() As String
-        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "t27a-run-" & Guid.NewGuid().ToString("N")) & IO.Path.DirectorySeparatorChar
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "t27x-run-" & Guid.NewGuid().ToString("N")) & IO.Path.DirectorySeparatorChar
         IO.Directory.CreateDirectory(folder)
         Dim entry As Func(Of String, Object, XElement) =
-            Function(name, withCN) New XElement("Task",
-                New XAttribute("TaskNameAttribute", name), New XAttribute("ItemCount1Attribute", 3), New XAttribute("ItemCount2Attribute", 1),
-                New XAttribute("ItemSizeAttribute", 2048), New XAttribute("CreatedItemsAttribute", 2), New XAttribute("UpdatedItemsAttribute", 1),
-                New XAttribute("SourceCount1Attribute", 3), New XAttribute("SourceCount2Attribute", 1), New XAttribute("DestinationCount1Attribute", 3),
-                New XAttribute("DestinationCount2Attribute", 1), New XAttribute("DestinationSizeAttribute", 2048),
-                New XAttribute("WithCNAttribute", withCN), New XAttribute("WithCAAttribute", 0))
-        ' An entry whose count is no number is listed but adds nothing to the totals.
-        Dim log As New XElement("ActivityLog", entry("Contracts", 2), New XElement("Note"), entry("Invoices", 3), entry("Broken", "many"))
-        log.Save(folder & "ActivityLogFileName")
+            Function(name, uploadSize) New XElement("Stat",
+                New XAttribute("IdentifierName_", "ProductStat_"), New XAttribute("Listname_", name),
+                New XAttribute("UploadFileCount_", 3), New XAttribute("RecordFiles_", 1), New XAttribute("UploadFileSize_", uploadSize),
+                New XAttribute("DownloadFileCount_", ""), New XAttribute("DownloadRecordFile_Count", ""),
+                New XAttribute("UploadFileCount_Lib", 0), New XAttribute("DownloadFileCount_Lib", 0), New XAttribute("DownloadFileSize_Count", 0),
+                New XAttribute("UploadFileSize_Lib", 0), New XAttribute("DownloadFileSize_Count_Lib", 0), New XAttribute("RecordFiles_Lib", 0),
+                New XAttribute("DownloadFileSize_Lib", 0), New XAttribute("FolderUploadFileCount", 0), New XAttribute("FolderDownloadFileCount", 0))
+        ' An entry whose size is no number is listed but adds nothing to the totals.
+        Dim log As New XElement("ActivityLog", entry("Contracts", 2), entry("Invoices", 3), entry("Broken", "many"))
+        log.Save(folder & "Log_")
         Return folder
     End Function
 
     <Fact>
-    Public Sub ViewingARunShowsTheReportOfItsActivityLogWithTotalsAboveTheTasks()
+    Public Sub ViewingARunShowsTheSummaryOfItsActivityLogWithTotalsBelowTheLibraries()
         Dim folder As String = NewRunFolder()
         Using window As New Tasks.MainForm()
             Dim handle As IntPtr = window.LogGrid.Handle
@@ -78,15 +79,14 @@ Public Class ActivityViewerJoinTests
 
             window.DoAction(Tasks.Resources2.Action06())
 
-            Assert.Equal(New String() {"ActivityReportMethodName", "SITE_WISE_ACTIVITIES", "VIRTUAL_SERVER_ACTIVITIES"}, tabs.ToArray())
-            ' Totals row, blank row, one numbered row per task of the log (the element without a task name is no entry).
-            Assert.Equal(5, reportRows.Count)
-            Assert.StartsWith("TotalRowLabel|", reportRows(0))
-            Assert.Contains("WithCNLabel5TotalWithCALabel0", reportRows(0))
-            Assert.EndsWith("Contracts", reportRows(2).Split("|"c)(0))
-            Assert.EndsWith("Invoices", reportRows(3).Split("|"c)(0))
-            Assert.Contains("WithCNLabel3WithCALabel0", reportRows(3))
-            Assert.EndsWith("Broken", reportRows(4).Split("|"c)(0))
+            Assert.Equal(New String() {"SummaryViewName", "ErrorListViewName", "SecondaryLogViewName", "PrimaryLogViewName", "ReportViewName", "SettingsViewName"}, tabs.ToArray())
+            ' One numbered row per library of the log, then the totals row (the uploaded sizes of the readable entries: 2 + 3 KB).
+            Assert.Equal(4, reportRows.Count)
+            Assert.EndsWith("Contracts", reportRows(0).Split("|"c)(0))
+            Assert.EndsWith("Invoices", reportRows(1).Split("|"c)(0))
+            Assert.EndsWith("Broken", reportRows(2).Split("|"c)(0))
+            Assert.StartsWith("TotalUsage_Lib_Folder_I|", reportRows(3))
+            Assert.EndsWith("5 KB", reportRows(3).Split("|"c)(1))
             Assert.True(canSave)
         End Using
     End Sub

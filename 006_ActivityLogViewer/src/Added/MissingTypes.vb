@@ -104,10 +104,15 @@ Namespace Legacy
 End Namespace
 
 Namespace Loaders
-    ''' <summary>Reads an activity log of the current format: 027's viewer ActivityExport.ActivityLogExporter under the name that the window's checks use.</summary>
+    ''' <summary>Reads an activity log of the current format: 027's viewer MappingWizard.ActivityLogExporter under the name that the window's checks use.</summary>
     Public Class LoaderLogViewer
-        Inherits ActivityExport.ActivityLogExporter
+        Inherits MappingWizard.ActivityLogExporter
         Implements Core.ILogViewer
+
+        ''' <summary>The dialog sets the run's task name and type before it loads a page.</summary>
+        Public Sub New()
+            MyBase.New(String.Empty, String.Empty)
+        End Sub
     End Class
 End Namespace
 

@@ -14,6 +14,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 		Unknown = NotSpecified,
 		Success = Complete,
 		SuccessWithError = Incomplete,
-		Fail = Terminated
+		Fail = Terminated,
+		// The names 027's other-version activity viewer (MappingWizard.ActivityLogExporter) reads a move's result by.
+		Succeed = Complete,
+		SucceedWithWarning = Incomplete,
+		Failed = Terminated
 	}
 }
