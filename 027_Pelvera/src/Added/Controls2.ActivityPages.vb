@@ -64,18 +64,20 @@ Namespace Controls2
         Inherits GridContainer
         Implements ILogFilterHost
 
-        Private ReadOnly _filter As New ToolStripComboBox() With {.DropDownStyle = ComboBoxStyle.DropDownList}
-        Private ReadOnly _errors As New ToolStripButton() With {.CheckOnClick = True, .Checked = True}
-        Private ReadOnly _warnings As New ToolStripButton() With {.CheckOnClick = True, .Checked = True}
-        Private ReadOnly _successes As New ToolStripButton() With {.CheckOnClick = True, .Checked = True}
-        Private ReadOnly _ignored As New ToolStripButton() With {.CheckOnClick = True, .Checked = True}
+        Private ReadOnly _filter As New ToolStripComboBox() With {.DropDownStyle = ComboBoxStyle.DropDownList, .Alignment = ToolStripItemAlignment.Right}
+        Private ReadOnly _groupBy As New ToolStripLabel("Group by:") With {.Alignment = ToolStripItemAlignment.Right}
+        Private ReadOnly _errors As New ToolStripButton("Errors") With {.CheckOnClick = True, .Checked = True}
+        Private ReadOnly _warnings As New ToolStripButton("Warnings") With {.CheckOnClick = True, .Checked = True}
+        Private ReadOnly _ignored As New ToolStripButton("Ignored") With {.CheckOnClick = True, .Checked = True}
+        Private ReadOnly _successes As New ToolStripButton("Completed") With {.CheckOnClick = True, .Checked = True}
 
-        ''' <summary>The task's type is passed as 020's filterable page takes it; the combo lists the two views of the log.</summary>
-        Public Sub New(ByVal name As String, ByVal taskType As String)
+        ''' <summary>As 020's filterable page: the combo groups by destination URL or source path; the "T301" selector hides its label.</summary>
+        Public Sub New(ByVal name As String, ByVal selectorId As String)
             MyBase.New(name)
-            _filter.Items.AddRange(New Object() {TaskWizard.ResourceStrings.colLogMessageHeader(), TaskWizard.ResourceStrings.ColDirectoryCaption()})
+            _filter.Items.AddRange(New Object() {"Destination URL", "Source Path"})
+            _groupBy.Visible = selectorId <> "T301"
             Dim toolbar As New ToolStrip() With {.Dock = DockStyle.Top, .GripStyle = ToolStripGripStyle.Hidden}
-            toolbar.Items.AddRange(New ToolStripItem() {_filter, _errors, _warnings, _successes, _ignored})
+            toolbar.Items.AddRange(New ToolStripItem() {_errors, _warnings, _ignored, _successes, _filter, _groupBy})
             Controls.Add(toolbar)
         End Sub
 
