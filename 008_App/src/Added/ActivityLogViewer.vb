@@ -1,47 +1,56 @@
-' Missing viewer of a run's activity log, written from its callers (history form, task manager).
+' The viewer of a run's activity log that 008's windows hand to the per-run activity dialog (015's
+' ItemImport.TaskActivityForm, over 012's App.Core.IActivityLogViewer and 015's ItemImport.IProcessStatusHost). The
+' list exporter's own viewer (015's ActivityReports.ActivityLogReport, its report pages over the run's database) is
+' out of the build, so this one has no pages: the dialog shows the run and opens its log folder.
 Imports System.IO
 
 ''' <summary>An activity log file.</summary>
 Public Class ActivityLogFile
-    Implements IActivityLogViewer
+    Implements IActivityLogViewer, ItemImport.IProcessStatusHost
 
     Public Sub New(ByVal logPath As String)
-        Me.LogPath = logPath
+        Me.ActivityLogPath = logPath
     End Sub
 
-    Public ReadOnly Property LogPath As String
+    Public Property TaskName As String Implements IActivityLogViewer.TaskName
+    Public Property TaskType As String Implements IActivityLogViewer.TaskType
+    Public Property ActivityLogPath As String Implements IActivityLogViewer.ActivityLogPath
+    Public Property TaskActivityPages As New List(Of Global.App.Grid.IPageView) Implements IActivityLogViewer.TaskActivityPages
+    Public Property ActivityDialog As Form Implements IActivityLogViewer.ActivityDialog
 
-    Public Function ReadText() As String
-        Return If(File.Exists(LogPath), File.ReadAllText(LogPath), "")
+    Public Sub Initialize(ByVal pageViewName As String) Implements IActivityLogViewer.Initialize
+    End Sub
+
+    Public Sub Load(ByVal pageViewName As String) Implements IActivityLogViewer.Load
+    End Sub
+
+    Public Function CancelLoad(ByVal pageViewName As String) As Boolean Implements IActivityLogViewer.CancelLoad
+        Return False
     End Function
-End Class
 
-''' <summary>Shows the run that the controller points at and its activity log; next/previous move through the runs.</summary>
-Public Class ActivityLogViewerForm
-    Inherits Form
-
-    Private ReadOnly controller As IActionHandler
-    Private ReadOnly details As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both, .Dock = DockStyle.Fill}
-    Private ReadOnly previousButton As New Button With {.Text = "<", .Dock = DockStyle.Left}
-    Private ReadOnly nextButton As New Button With {.Text = ">", .Dock = DockStyle.Right}
-
-    Public Sub New(ByVal controller As IActionHandler, ByVal viewer As IActivityLogViewer)
-        Me.controller = controller
-        Dim buttons As New Panel With {.Dock = DockStyle.Bottom, .Height = 28}
-        buttons.Controls.Add(previousButton)
-        buttons.Controls.Add(nextButton)
-        Controls.Add(details)
-        Controls.Add(buttons)
-        AddHandler previousButton.Click, Sub() If controller.DoPrevious() Then ShowRun(New ActivityLogFile(controller.ActivityLogPath))
-        AddHandler nextButton.Click, Sub() If controller.DoNext() Then ShowRun(New ActivityLogFile(controller.ActivityLogPath))
-        ShowRun(TryCast(viewer, ActivityLogFile))
+    Public Sub [AddHandler](ByVal reporter As ItemImport.TaskActivityForm.ProcessStatusReporter) Implements ItemImport.IProcessStatusHost.AddHandler
     End Sub
 
-    Private Sub ShowRun(ByVal log As ActivityLogFile)
-        Text = controller.TaskName
-        details.Text = String.Join(Environment.NewLine, controller.StartTime, controller.EndTime, controller.ElapsedTime, controller.Remarks, If(log Is Nothing, "", log.ReadText()))
-        previousButton.Enabled = controller.CanMovePrevious()
-        nextButton.Enabled = controller.CanMoveNext()
-        controller.SetFlagAsRead()
+    ''' <summary>No page to save.</summary>
+    Public Function IsExportEnabled() As Boolean Implements ItemImport.IProcessStatusHost.IsExportEnabled
+        Return False
+    End Function
+
+    Public Sub Serialize(ByVal pageViewName As String, ByVal folderPath As String, ByVal selectedTasks As Dictionary(Of String, Boolean)) Implements ItemImport.IProcessStatusHost.Serialize
+    End Sub
+
+    ''' <summary>The folder of the run's log: the path itself, or the folder that holds the log file.</summary>
+    Private ReadOnly Property LogFolder As String
+        Get
+            Return If(Directory.Exists(ActivityLogPath), ActivityLogPath, Path.GetDirectoryName(ActivityLogPath))
+        End Get
+    End Property
+
+    Public Function PromptForActivityLogFolderDisplay() As Boolean Implements ItemImport.IProcessStatusHost.PromptForActivityLogFolderDisplay
+        Return Not String.IsNullOrEmpty(ActivityLogPath) AndAlso Directory.Exists(LogFolder)
+    End Function
+
+    Public Sub OpenLogFolder() Implements ItemImport.IProcessStatusHost.OpenLogFolder
+        Process.Start(LogFolder)
     End Sub
 End Class

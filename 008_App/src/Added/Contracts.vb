@@ -1,38 +1,21 @@
 ' Missing contracts of the launcher and of the list-exporter task manager, written from their
 ' implementers (the main windows and the history form) and callers.
 
-''' <summary>Navigation over the runs of a task's history and the values of the current run.</summary>
+''' <summary>Navigation over the runs of a task's history and the values of the current run: 012's run navigator,
+''' which the per-run activity dialog (015's ItemImport.TaskActivityForm) takes.</summary>
 Public Interface IHistoryNavigator
-    ReadOnly Property ActivityLogPath() As String
-    ReadOnly Property StartTime() As String
-    ReadOnly Property EndTime() As String
-    ReadOnly Property ElapsedTime() As String
-    ReadOnly Property Remarks() As String
-    ReadOnly Property SourceDomainUserName() As String
-    Property Unread() As Boolean
-    Property Unlock() As Boolean
-    ReadOnly Property UnreadItemCount() As Integer
-    Function CanMoveNext() As Boolean
-    Function CanMovePrevious() As Boolean
-    Function DoNext() As Boolean
-    Function DoPrevious() As Boolean
+    Inherits Global.App.Core.IActivityLogNavigator
 End Interface
 
-''' <summary>The task shown, and the viewer dialog of its activity log.</summary>
+''' <summary>The task shown, and the viewer dialog of its activity log (IActivityLogViewer is 012's, a project import).</summary>
 Public Interface IMainFormActions
-    ReadOnly Property TaskName() As String
-    ReadOnly Property TaskType() As String
+    Inherits Global.App.Core.ITaskInfo
     Sub LoadActivityLogViewerDialog(ByVal controller As IActionHandler, ByVal viewer As IActivityLogViewer)
 End Interface
 
 ''' <summary>What an activity-log viewer dialog asks of the window that opened it.</summary>
 Public Interface IActionHandler
     Inherits IHistoryNavigator, IMainFormActions
-    Sub SetFlagAsRead()
-End Interface
-
-''' <summary>Reads one activity log.</summary>
-Public Interface IActivityLogViewer
 End Interface
 
 ''' <summary>Marks a window that hosts the task components.</summary>
@@ -80,27 +63,14 @@ End Class
 
 ' Launcher window (App.Forms.MainForm).
 
-''' <summary>The selected task of the launcher and the values of its last run.</summary>
+''' <summary>The selected task of the launcher and the values of its last run (012's run navigator).</summary>
 Public Interface IFormState
-    ReadOnly Property TaskName() As String
-    ReadOnly Property TaskType() As String
-    ReadOnly Property ActivityLogPath() As String
+    Inherits Global.App.Core.IActivityLogNavigator
     ReadOnly Property DomainUserName() As String
-    ReadOnly Property SourceDomainUserName() As String
-    ReadOnly Property StartTime() As String
-    ReadOnly Property EndTime() As String
-    ReadOnly Property ElapsedTime() As String
-    ReadOnly Property Remarks() As String
-    Property Unread() As Boolean
-    Property Unlock() As Boolean
-    ReadOnly Property UnreadItemCount() As Integer
 End Interface
 
 Public Interface IActivityLogController
-    Function CanMoveNext() As Boolean
-    Function CanMovePrevious() As Boolean
-    Function DoNext() As Boolean
-    Function DoPrevious() As Boolean
+    Inherits Global.App.Core.IActivityLogNavigator
 End Interface
 
 Public Interface IFormHost

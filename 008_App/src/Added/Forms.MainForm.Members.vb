@@ -15,6 +15,11 @@ Namespace Forms
         Private ReadOnly CmdExportSettings As New Button()
 
         Private currentIndex As Integer
+
+        ''' <summary>Marks the selected run as read (012's run navigator), as the task manager does.</summary>
+        Public Sub SetFlagAsRead() Implements IActivityLogController.SetFlagAsRead
+            Unread = False
+        End Sub
         Private rowCount As Integer
         Private currentProcessName As String = String.Empty
         Private runnerMonitor As RunnerMonitor

@@ -16,9 +16,10 @@ Namespace Retention
             OpenLogFolderButton.Enabled = hasRows
         End Sub
 
-        ''' <summary>Opens the activity log of the current run.</summary>
+        ''' <summary>Opens the activity log of the current run (its task name and type read first, as the other commands do).</summary>
         Private Sub ShowTaskActivityLog()
             If TaskHistoryGridView.CurrentRow IsNot Nothing AndAlso TaskHistoryGridView.CurrentRow.Tag IsNot Nothing Then
+                ShowCurrentTaskDetails()
                 LoadActivityLogViewerDialog(Me, New ActivityLogFile(CStr(TaskHistoryGridView.CurrentRow.Tag)))
             End If
         End Sub

@@ -46,13 +46,6 @@ Namespace TaskTree
         Inherits ProductDialog
     End Class
 
-
-    Public Class ActivityLogViewerDialog
-        Inherits ActivityLogViewerForm
-        Public Sub New(ByVal controller As IActionHandler, ByVal viewer As IActivityLogViewer)
-            MyBase.New(controller, viewer)
-        End Sub
-    End Class
 End Namespace
 
 ''' <summary>The launcher's captioned dialog (Forms.MainForm.OpenBlankDialog); the about dialog is 006's LicenseInfoForm.</summary>

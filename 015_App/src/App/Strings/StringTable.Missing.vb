@@ -8,8 +8,9 @@ Partial Friend NotInheritable Class StringTable
     Friend Shared Function ActivityLogImageListStreamKey() As String
         Return NameOf(ActivityLogImageListStreamKey)
     End Function
+    ''' <summary>A file dialog's filter: the placeholder in the "name|pattern" form a filter needs.</summary>
     Friend Shared Function ActivitySaveFileFilter() As String
-        Return NameOf(ActivitySaveFileFilter)
+        Return NameOf(ActivitySaveFileFilter) & "|*.*"
     End Function
     Friend Shared Function ActivitySaveFileTitle() As String
         Return NameOf(ActivitySaveFileTitle)
