@@ -4,8 +4,10 @@
 Public Class RunHistoryTests
 
     Public Sub New()
+        Pelvera.Windows.Application.Usage.Product.InitializeProductInfo(System.Diagnostics.FileVersionInfo.GetVersionInfo(GetType(App.Program).Assembly.Location))
         Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
         writer.ErrorLogPath = System.IO.Path.GetTempPath()
+        App.Startup.Application.CurrentApplication = New App.Startup.Application()
     End Sub
 
     <Fact>
@@ -32,6 +34,27 @@ Public Class RunHistoryTests
                 End Sub)
         End Using
         Assert.Equal({"Orders 09:00 True", "Orders 10:00 False"}, shown)
+    End Sub
+
+    ''' <summary>The task manager's own history panel: View Activity Log opens the same dialog on the run selected there.</summary>
+    <Fact>
+    Public Sub TaskManagerViewActivityLogOpensTheActivityDialogOnTheSelectedRun()
+        Dim shown As String = Nothing
+        Using window As New App.TaskTree.MainForm()
+            Dim grid As DataGridView = window.TaskHistoryGridView
+            Dim handle As IntPtr = grid.Handle
+            grid.Rows(grid.Rows.Add("10:00", "10:05", "0:05", "latest", False, "alice")).Tag = System.IO.Path.GetTempPath()
+            grid.Rows(grid.Rows.Add("09:00", "09:02", "0:02", "earlier", False, "alice")).Tag = System.IO.Path.GetTempPath()
+            grid.CurrentCell = grid.Rows(1).Cells("StartTimeColumn")
+
+            TaskManagerDialogTests.ClickAndAnswer(Of ItemImport.TaskActivityForm)(window.ViewActivityLogButton,
+                Sub(dialog)
+                    GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dialog, New Object() {EventArgs.Empty})
+                    shown = dialog.txtStartTime.Text & " " & dialog.txtRemarks.Text
+                    dialog.Close()
+                End Sub)
+        End Using
+        Assert.Equal("09:00 earlier", shown)
     End Sub
 
 End Class

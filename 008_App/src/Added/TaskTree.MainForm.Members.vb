@@ -9,9 +9,29 @@ Namespace TaskTree
         Private withoutCancel As Boolean
         Private isLeftButtonDown As Boolean
         Private SelectedTaskName As String = String.Empty
-        Private totalNoOfTasks As Integer
         Private TotalNoOfTasksIterated As Integer
-        Private prevTaskHistoryRowIndex As Integer = -1
+
+        ''' <summary>The history's run count: the history loader sets it under this name, the navigator and the log
+        ''' commands read mHistoryCount.</summary>
+        Private Property totalNoOfTasks As Integer
+            Get
+                Return mHistoryCount
+            End Get
+            Set(ByVal value As Integer)
+                mHistoryCount = value
+            End Set
+        End Property
+
+        ''' <summary>The selected run: the history's selection handler sets it under this name, the navigator
+        ''' (LoadHistoryDetails, next/previous) reads mHistoryIndex.</summary>
+        Private Property prevTaskHistoryRowIndex As Integer
+            Get
+                Return mHistoryIndex
+            End Get
+            Set(ByVal value As Integer)
+                mHistoryIndex = value
+            End Set
+        End Property
         Private cancelController As CancelController
 
         ''' <summary>Marks the selected run as read (IActionHandler).</summary>
@@ -49,6 +69,12 @@ Namespace TaskTree
         ''' argument. The process is tracked until it exits, so the window is not closed under it.
         ''' </summary>
         Private Sub DirectoryUsageLog(ByVal command As String, ByVal argument As String)
+            ' The view-activity-log command opens the selected run's activity dialog, as the history window's twin
+            ' command does (Retention.TaskHistoryForm.DoCommand).
+            If command = ResourceStrings.ActivityLogCommand() Then
+                If TaskHistoryGridView.CurrentRow IsNot Nothing Then LoadActivityLogViewerDialog(Me, New ActivityLogFile(ActivityLogPath))
+                Return
+            End If
             Try
                 Dim taskProcess As New Process()
                 taskProcess.StartInfo = New ProcessStartInfo(Path.Combine(AppPaths.ApplicationPath(), command), argument)

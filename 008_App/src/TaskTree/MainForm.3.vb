@@ -297,7 +297,7 @@ Partial Public Class MainForm
     DirectoryUsageLog(ResourceStrings.ActionSixCommand(), "")
   End Sub
 
-  Private Sub OnActionSevenClick(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub OnActionSevenClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ViewActivityLogMenuItem.Click, ViewActivityLogButton.Click
     DirectoryUsageLog(ResourceStrings.ActivityLogCommand(), "")
   End Sub
 
@@ -416,7 +416,7 @@ Partial Public Class MainForm
   Private Sub OnFormShown(ByVal sender As Object, ByVal e As System.EventArgs)
   End Sub
 
-  Private Sub OnTaskSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub OnTaskSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TaskHistoryGridView.SelectionChanged
     Dim currentRow As DataGridViewRow = Nothing
     Try
       ' While selection is suppressed, no history details load, but the Finally block still
@@ -444,7 +444,7 @@ Partial Public Class MainForm
     End If
   End Sub
 
-  Private Sub OnActivityLogKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+  Private Sub OnActivityLogKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TaskHistoryGridView.KeyDown
     ' Only plain Enter with no modifier keys triggers the action. Handled stops further processing
     ' of the key.
     If e.KeyCode = Keys.Enter And Not e.Alt And Not e.Control And Not e.Shift And ViewActivityLogButton.Enabled Then
