@@ -4,6 +4,8 @@ Imports WizardFramework
 Imports Pelvera.XPlica
 Imports Pelvera.XPlica.Exporting
 Imports Pelvera.XPlica.Exporting.Model
+' The task's comment options (018's FileOptions.CheckInCommentOption); 035 holds a type of the same name.
+Imports CheckInCommentOptions = Pelvera.XPlica.Exporting.Model.CheckInCommentOptions
 
 Imports Pelvera.Office.Application.TasksManagement.Model.Actions
 Imports Pelvera.Office.Application.UI

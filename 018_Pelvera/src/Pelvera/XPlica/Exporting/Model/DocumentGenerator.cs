@@ -12,7 +12,13 @@ namespace Pelvera.XPlica.Exporting.Model
         FromExternalReferenceFile,
         FromSource,
         Specified,
-        CheckInCommentsForNewVersions
+        CheckInCommentsForNewVersions,
+        // The names that 039's check-in options page (App/Export/Ui) uses: the default (empty) comment, the lookup
+        // file's column, the comment with macros, and the specified (empty) comment.
+        UseDefaultComments = DoNotMigrate,
+        UseLookupColumn = FromExternalReferenceFile,
+        UseMacros = Specified,
+        UseSpecifiedComment = CheckInCommentsForNewVersions
     }
 
     /// <summary>

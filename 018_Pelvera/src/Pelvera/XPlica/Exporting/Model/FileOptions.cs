@@ -34,7 +34,11 @@ namespace Pelvera.XPlica.Exporting.Model
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             Skiptheitem = LeaveAsIs,
             Continueandpostafte = 3,
-            Stopthejob = 4
+            Stopthejob = 4,
+            // The names that 039's check-in options page (App/Export/Ui) uses.
+            Leave = LeaveAsIs,
+            Remove = Overwrite,
+            Discard = CheckIn
         }
 
         public enum DocumentStatusOptions
@@ -92,7 +96,11 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's item selection page (ItemsExportView) uses.
             CreateVersion = CreateNewVersion,
             Replace = Overwrite,
-            Ignore = DontOverwrite
+            Ignore = DontOverwrite,
+            // The names that 039's check-in options page (App/Export/Ui) uses.
+            Append = PrependOrAppend,
+            SkipFile = DontOverwrite,
+            CreateNewVersions = CreateNewVersion
         }       
 
         public enum ExportVersionType
@@ -118,7 +126,9 @@ namespace Pelvera.XPlica.Exporting.Model
             LastVersion = LatestVersion,
             FirstVersion = LatestVersion,
             NVersion = LastNVersions,
-            NDaysOld = LastNDaysVersions
+            NDaysOld = LastNDaysVersions,
+            // The name that 039's check-in options page (App/Export/Ui) uses.
+            AllVersionsAsSingleUnit = AllVersions
         }
 
 

@@ -22,6 +22,8 @@ Namespace Pelvera.Office.Application.UI
         AngleParenthesis = 1
         SquareBrackets = 2
         FlowerBraces = 3
+        ' The name that 039's check-in options page (App/Export/Ui) asks for: the first style.
+        http = DollarAndParenthesis
     End Enum
 
 End Namespace
