@@ -576,7 +576,7 @@ Public Class MetadataLookupPage
                 Me.taskSettings.Lookup.TimeFormat = TimeFormatComboBox.Text
             End If
 
-            Me.taskSettings.Lookup.MetadataUserIDQueryType = Pelvera.Office.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName
+            Me.taskSettings.Lookup.MetadataUserIDQueryType = Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName
 
             Dim column As String
 

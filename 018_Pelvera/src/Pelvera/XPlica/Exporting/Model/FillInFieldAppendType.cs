@@ -12,6 +12,11 @@ namespace Pelvera.XPlica.Exporting.Model
         // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
         // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
         AppendDestination = 3,
-        AppendSource = 4
+        AppendSource = 4,
+        // The names that 039's metadata file page (App/Export/Ui) uses: no new values, new values always, and the
+        // source's values added to the destination's.
+        Overwrite = DoNotAddNewValues,
+        Append = AlwaysAddNewValues,
+        Adjoin = AppendDestination
     }
 }

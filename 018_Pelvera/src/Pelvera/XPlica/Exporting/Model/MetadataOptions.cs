@@ -13,6 +13,11 @@ namespace Pelvera.XPlica.Exporting.Model
         // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
         // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
         CreateAndPopulate = 4,
-        PopulateOnly = 5
+        PopulateOnly = 5,
+        // The names that 039's metadata file page (App/Export/Ui) uses.
+        None = DoNotImport,
+        All = ImportAll,
+        Custom = ImportSelected,
+        CustomNotIncluding = IgnoreSelected
     }
 }
