@@ -5,9 +5,18 @@ Namespace WizardFramework
 ''' <summary>
 ''' What part 039's metadata file page (App\Export\Ui\MetadataLookupPage) calls on its base: the navigation buttons
 ''' follow the page's entries again (ValidateControls), the error shown beside a control, and whether the page is the
-''' navigator's current view.
+''' navigator's current view; and the banner text its date options page's designer sets (Message, the page's description).
 ''' </summary>
 Partial Public Class WizardPageBase
+
+    Public Property Message() As String
+        Get
+            Return Description
+        End Get
+        Set(ByVal value As String)
+            Description = value
+        End Set
+    End Property
 
     Protected Sub ValidateControls()
         RefreshButtons()

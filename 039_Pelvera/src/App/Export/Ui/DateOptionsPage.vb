@@ -760,8 +760,8 @@ Namespace App.Export.Ui
 #Region "Declarations"
 
         Private _taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
-        Private _taskMetadata As Pelvera.XPlica.Exporting.Model.TaskMetadata
-        Private _lookup As Pelvera.XPlica.Exporting.Model.MetadataLookup
+        Private _taskMetadata As Pelvera.XPlica.Exporting.Model.MetadataSettings
+        Private _lookup As Pelvera.XPlica.Exporting.Model.LookupDataFile
         Private _metadataEnabled As Boolean = False
 #End Region
 

@@ -9,9 +9,9 @@ Friend Class SystemUserOptionsPage
     ''' Assigned in Load. If Save runs before Load, metadata is Nothing, the exception is logged and
     ''' nothing is stored.
     ''' </summary>
-    Private metadata As Pelvera.XPlica.Exporting.Model.UserSettings
+    Private metadata As Pelvera.XPlica.Exporting.Model.MetadataSettings
     Private taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
-    Private lookup As Exporting.Model.MetadataSettings
+    Private lookup As Exporting.Model.LookupDataFile
     Private isLocked As Boolean = False
 
     ''' <summary>
@@ -380,7 +380,7 @@ Friend Class SystemUserOptionsPage
                     metadata.FileModifiedBy = ""
                 End If
                 ' Users are always looked up by user ID, whatever the selections above.
-                metadata.SystemUserIDQueryType = Pelvera.Office.SharePoint.Remoting. _
+                metadata.SystemUserIDQueryType = Pelvera.SharePoint.Remoting. _
                                     RequestManagement.UserIDQueryType.UserID
                 ' Stored as the combo index, 0 or 1, or -1 when nothing is selected.
                 metadata.SystemUserFailSafeOptions = FailSafeActionCombo.SelectedIndex

@@ -37,7 +37,12 @@ namespace Pelvera.XPlica.Exporting.Model
         /// from a source.
         /// </summary>
         MetadataFileColumn,
-        SharePointColumn
+        SharePointColumn,
+        // The names that 039's content approval page (App/Export/Ui) uses: the status left as it is, taken from a
+        // metadata file column, and a value of its own for the status reset.
+        NoChange = None,
+        UseColumn = MetadataFileColumn,
+        Reset = 8
     }
 
     /// <summary>
@@ -66,7 +71,12 @@ namespace Pelvera.XPlica.Exporting.Model
         NoChange = UseDefault,
         AssignContent = Specified,
         ClearContent = FromSharePoint,
-        AssignMetadata = FromMetadata
+        AssignMetadata = FromMetadata,
+        // The names that 039's content type page (App/Export/Ui) uses, read the same way (its combo box index + 1).
+        CreateDefaultContentType = UseDefault,
+        CreateContentType = Specified,
+        UseExistingContentType = FromSharePoint,
+        CompareWithMetadataFile = FromMetadata
     };
 
     /// <summary>
@@ -81,7 +91,10 @@ namespace Pelvera.XPlica.Exporting.Model
         // The names that 039's system dates page uses.
         NotAssigned = None,
         AssignFromSource = SharePointColumn,
-        AssignFromMetadataFile = MetadataFileColumn
+        AssignFromMetadataFile = MetadataFileColumn,
+        // The names that 039's date options page (App/Export/Ui) uses: the crawled (source) date, a metadata file column.
+        FromCrawling = SharePointColumn,
+        Manual = MetadataFileColumn
     }
 
     /// <summary>
@@ -93,6 +106,9 @@ namespace Pelvera.XPlica.Exporting.Model
         None,
         Specific,
         MetadataFileColumn,
-        SharePointColumn
+        SharePointColumn,
+        // The names that 039's system users page (App/Export/Ui) uses for its codes 3 and 2.
+        NullValue = SharePointColumn,
+        Person = MetadataFileColumn
     }
 }

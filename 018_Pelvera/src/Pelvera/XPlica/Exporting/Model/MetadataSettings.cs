@@ -10,7 +10,7 @@ namespace Pelvera.XPlica.Exporting.Model
     /// XML unchanged, but changing these values does not.
     /// </summary>
     [XmlTypeAttribute(Namespace = "http://schemas.vendor.example/xplica2010/metadatasettings/", TypeName = "MetadataSettings")]
-    public class MetadataSettings
+    public partial class MetadataSettings
     {
         /// <summary>
         /// Members are written to the XML by name, so renaming one breaks existing profiles.

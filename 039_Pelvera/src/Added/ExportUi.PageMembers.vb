@@ -8,7 +8,7 @@ Imports System.Runtime.CompilerServices
 
 Namespace App.Export.Ui
 
-    Public Module TaskNames
+    Partial Public Module TaskNames
 
         <Extension()>
         Public Function GetWorkflowName(ByVal task As Pelvera.XPlica.TaskBase) As String
@@ -59,5 +59,25 @@ Namespace f
         End Sub
 
     End Class
+
+End Namespace
+
+Namespace App.Export.Ui
+
+    Partial Class ContentApprovalPage
+        ' The task's file options and metadata file that Load takes from the task settings.
+        Private FileOptions As Pelvera.XPlica.Exporting.Model.FileOptions
+        Private Lookup As Pelvera.XPlica.Exporting.Model.LookupDataFile
+    End Class
+
+    Partial Public Module TaskNames
+
+        ''' <summary>The kind of task the content approval page compares with its source type (TaskBase.TaskType).</summary>
+        <Extension()>
+        Public Function GetSourceType(ByVal task As Pelvera.XPlica.TaskBase) As String
+            Return task.TaskType
+        End Function
+
+    End Module
 
 End Namespace

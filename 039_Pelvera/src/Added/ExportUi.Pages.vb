@@ -1,21 +1,23 @@
 ' What the export wizard's check-in options page (App\Export\Ui\CheckInOptionsPage) names and no file holds:
-' - AppHost.Logger: the log it writes its failures to, the application's active error log writer (part 017's ErrorLog),
-'   as ApplicationServices.AppHost's accessors give it (the page's AppHost is this namespace);
+' - AppHost.Logger (and AppHost.GetInstance, as the content approval page and ReferenceSelectionForm name it): the log
+'   it writes its failures to, the application's active error log writer (part 017's ErrorLog), as
+'   ApplicationServices.AppHost's accessors give it (the pages' AppHost is this namespace);
 ' - XPlicaMessages: its string table; each member is a placeholder, its own name (hidden strings are not decoded).
 Imports Pelvera.Windows.Application.Logging
 
 Namespace AppHost
 
-    Public NotInheritable Class Logger
+    Public Module PageLog
 
-        Private Sub New()
-        End Sub
-
-        Public Shared Function WriteToLog(ByVal moduleName As String, ByVal functionName As String, ByVal errorMessage As String) As Boolean
-            Return ErrorLog.ActiveErrorLogWriter.WriteToLog(moduleName, functionName, errorMessage)
+        Public Function Logger() As IErrorLogWriter
+            Return ErrorLog.ActiveErrorLogWriter
         End Function
 
-    End Class
+        Public Function GetInstance() As IErrorLogWriter
+            Return ErrorLog.ActiveErrorLogWriter
+        End Function
+
+    End Module
 
 End Namespace
 
