@@ -81,3 +81,14 @@ Namespace App.Export.Ui
     End Module
 
 End Namespace
+
+Namespace ReferenceSelection
+
+    ''' <summary>What the migration item page reads on its navigator: whether several lists are exported, and the
+    ''' node selected in the site tree.</summary>
+    Partial Public Interface ExportWizardContext
+        ReadOnly Property IsMultipleLists() As Boolean
+        ReadOnly Property SelectedNode() As WSSTreeNode
+    End Interface
+
+End Namespace

@@ -2,6 +2,8 @@ Imports Pelvera.XPlica.Exporting.Model.Metadata
 Imports Pelvera.XPlica
 Imports Pelvera.XPlica.Functions
 Imports Pelvera.XPlica.Exporting.Model
+' The task's metadata settings (018); 035 holds a type of the same name.
+Imports MetadataSettings = Pelvera.XPlica.Exporting.Model.MetadataSettings
 Imports Pelvera.XPlica.Exporting
 Imports vORP7Z
 
