@@ -16,7 +16,7 @@ Public Class NewColumnDialog
     Private _listindex As Integer = 0
     Private m_credentials As ICredentials
     Private _hasFunctionChanged As Boolean
-    Private _functiondataset As Data.DataSet = New DataSet
+    Private _functiondataset As System.Data.DataSet = New DataSet
 
     ''' <summary>
     ''' These texts must match the items added in NewModeDialog_Load and the literal strings
