@@ -4,6 +4,8 @@
 ' - the preview of the metadata file (App.Levels.ConfigureDialog, the data file viewer): the sheet's row count and the
 '   metadata file read through its pages;
 ' - the sample file writer (FileExporter, the page names it unqualified): written to the temporary folder and opened.
+' And what the content approval page reads: the task's file options and metadata file it keeps, the task's source type
+' (TaskBase.TaskType).
 Imports System.Runtime.CompilerServices
 
 Namespace App.Export.Ui
@@ -79,16 +81,5 @@ Namespace App.Export.Ui
         End Function
 
     End Module
-
-End Namespace
-
-Namespace ReferenceSelection
-
-    ''' <summary>What the migration item page reads on its navigator: whether several lists are exported, and the
-    ''' node selected in the site tree.</summary>
-    Partial Public Interface ExportWizardContext
-        ReadOnly Property IsMultipleLists() As Boolean
-        ReadOnly Property SelectedNode() As WSSTreeNode
-    End Interface
 
 End Namespace

@@ -1,5 +1,5 @@
 ' What the export wizard's check-in options page (App\Export\Ui\CheckInOptionsPage) names and no file holds:
-' - AppHost.Logger (and AppHost.GetInstance, as the content approval page and ReferenceSelectionForm name it): the log
+' - AppHost.Logger (and AppHost.GetInstance, as the content approval page names it): the log
 '   it writes its failures to, the application's active error log writer (part 017's ErrorLog), as
 '   ApplicationServices.AppHost's accessors give it (the pages' AppHost is this namespace);
 ' - XPlicaMessages: its string table; each member is a placeholder, its own name (hidden strings are not decoded).
