@@ -161,15 +161,15 @@ Public Class ImportTaskWizardTests
 
     <Fact>
     Public Sub EditedTaskSavesThePermissionOptionsOfItsResultPage()
-        ' The main task's navigator (MainTaskPage) shows the permissions page (ResultPage); it is enabled for a task with
-        ' a permissions template.
-        Const MainTaskType As String = "SourceADSingle"
-        Dim task As New ImportModel.ContentSource(String.Empty, MainTaskType)
+        ' The server task's navigator (ServerTaskPage) shows the permissions page (ResultPage); it is enabled for a task
+        ' with a permissions template.
+        Const ServerTaskType As String = "SourceADMutiple"
+        Dim task As New ImportModel.ContentSource(String.Empty, ServerTaskType)
         task.TaskName = "Contracts"
         task.MetadataFileName = _metadataFile.ToLower()
         task.PermissionsMappingOptions.PermissionsTemplateName = "Default"
         task.Save()
-        Dim configurator As New TaskWizard.TaskConfigurator With {.TaskName = "Contracts", .TaskType = MainTaskType, .ApplicationPath = _root}
+        Dim configurator As New TaskWizard.TaskConfigurator With {.TaskName = "Contracts", .TaskType = ServerTaskType, .ApplicationPath = _root}
         Dim pages As New List(Of String)
 
         Dim result As DialogResult = DriveWizard(configurator,
@@ -183,7 +183,7 @@ Public Class ImportTaskWizardTests
 
         Assert.Equal(DialogResult.OK, result)
         Assert.Contains("PermissionsPage", pages)
-        Dim saved As PermissionsMappingOptions = New ImportModel.ContentSource("Contracts", MainTaskType).PermissionsMappingOptions
+        Dim saved As PermissionsMappingOptions = New ImportModel.ContentSource("Contracts", ServerTaskType).PermissionsMappingOptions
         Assert.Equal(NTFSMappingOptions.MigrateNTFSPermissionFromSourceToDestinationRootFolder, saved.NTFSPermissionsMappingOptions)
         Assert.Equal(GrantPermissionsOption.GrantPermissionsToSourceUsers, saved.GrantUserPermissions)
         Assert.Equal(PermissionsExistingOptions.ReplaceExistingPermissionsWithSource, saved.PermissionsExistingOptions)

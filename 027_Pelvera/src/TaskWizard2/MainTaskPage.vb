@@ -13,7 +13,7 @@ Friend Class MainTaskPage
     Private _taskPage As TaskPage
     Private _filterPage As AdvancedFilterPage
     Private _resultPage As ResultPage
-    ' [waits on an App/Filters page, not built yet] Private _moveFilesPage As MoveFilesPage
+    Private _moveFilesPage As MoveFilesPage
     Private _settingsPage As SettingsPage
 
     Public Sub New(ByVal settings As ImportModel.ContentSource)
@@ -22,14 +22,14 @@ Friend Class MainTaskPage
 
     Public Overrides Sub Initialize()
         _filterPage = New AdvancedFilterPage()
-        ' [waits on an App/Filters page, not built yet] _moveFilesPage = New MoveFilesPage()
+        ' [waits on SharePointConnection.ImportForm's resources] _moveFilesPage = New MoveFilesPage()
         _settingsPage = New SettingsPage(_taskSettings)
         _taskPage = New TaskPage(False, False)
         _resultPage = New ResultPage(_taskSettings)
 
         AddPage(New IntroPage())
-        ' [waits on an App/Filters page, not built yet] AddPage(New WebProfilePage())
-        ' [waits on an App/Filters page, not built yet] AddPage(_moveFilesPage)
+        AddPage(New WebProfilePage())
+        ' [waits on SharePointConnection.ImportForm's resources] AddPage(_moveFilesPage)
         AddPage(_taskPage)
         ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, False))
         AddPage(_resultPage)
@@ -50,9 +50,9 @@ Friend Class MainTaskPage
             Me._filterPage.Dirty(True)
         ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ColumnMappingPage Then
             ' [waits on an App/Filters page, not built yet] Me._resultPage.Dirty(True)
-        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is WebProfilePage Then
-            ' [waits on an App/Filters page, not built yet] Me._moveFilesPage.Dirty(True)
-            ' [waits on an App/Filters page, not built yet] Me._settingsPage.Dirty(True)
+        ElseIf TypeOf page Is WebProfilePage Then
+            ' [waits on SharePointConnection.ImportForm's resources] Me._moveFilesPage.Dirty(True)
+            Me._settingsPage.Dirty(True)
         End If
     End Sub
 
