@@ -130,6 +130,71 @@ Public Class UpdaterJobsTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Job 5, mapping templates: the library wizard for a saved task, on its mapping templates page, lists the user
+    ''' and domain templates saved in the program's config folder (after the "no template" entry); the user template
+    ''' chosen there is kept in the task on Finish.
+    ''' </summary>
+    <Fact>
+    Public Sub MappingTemplatesPageListsTheSavedTemplatesAndKeepsTheChosenOne()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "allListTemplates_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(root)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", root)
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = root
+        Dim userTemplates As String() = Nothing
+        Dim domainTemplates As String() = Nothing
+        Dim ticks As Integer = 0
+        Try
+            Dim userFolder As String = Path.Combine(root, "Config", "UserTemplateFolder")
+            Directory.CreateDirectory(userFolder)
+            File.WriteAllText(Path.Combine(userFolder, "Staff.xml"), "<Mapping />")
+            Directory.CreateDirectory(Path.Combine(root, "Config", "LookupDomainConfigFolder"))
+            Dim task As TaskSettings = TaskSettings.CreateInstance("", "LibraryTaskTypeName")
+            task.TaskName = "Contacts"
+            task.ActionType = Pelvera.DocKIT.AllList.BaseActionType.Update
+            Assert.True(task.Save(True))
+
+            Using timer As New Timer()
+                timer.Interval = 300
+                AddHandler timer.Tick, Sub()
+                                           Dim wizard As TaskWizardForm = Application.OpenForms.OfType(Of TaskWizardForm)().FirstOrDefault()
+                                           If wizard Is Nothing Then Return
+                                           ticks += 1
+                                           Select Case ticks
+                                               Case 1
+                                                   DirectCast(wizard.Navigator, INavigator).ActivateView("MappingTemplate")
+                                               Case 2
+                                                   Dim page As MappingTemplates = wizard.Controls.Find("ContainerPanel", True).Single().Controls.OfType(Of MappingTemplates)().Single()
+                                                   userTemplates = page.cboUserMapping.Items.Cast(Of String)().ToArray()
+                                                   domainTemplates = page.cboDomainMapping.Items.Cast(Of String)().ToArray()
+                                                   page.YestoUser.Checked = True
+                                                   page.cboUserMapping.SelectedIndex = 1
+                                               Case 3
+                                                   DirectCast(wizard.Controls.Find("FinishButton", True).Single(), Button).PerformClick()
+                                               Case 10
+                                                   wizard.DialogResult = DialogResult.Cancel
+                                           End Select
+                                       End Sub
+                timer.Start()
+                Assert.True(ListUpdater.Startup.Run({"Contacts", "LibraryTaskTypeName"}))
+                timer.Stop()
+            End Using
+            Assert.Equal({"DomainNamespace", "Staff.xml"}, userTemplates)
+            Assert.Equal({"DomainNamespace"}, domainTemplates)
+            Dim saved As TaskSettings = TaskSettings.CreateInstance("Contacts", "LibraryTaskTypeName")
+            Assert.Equal("Staff.xml", saved.Lookup.UserTemplateName)
+            Assert.Equal("", saved.Lookup.DomainTemplateName)
+        Finally
+            ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+            ErrorLog.ActiveErrorLogWriter = Nothing
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
+            Try
+                Directory.Delete(root, True)
+            Catch
+            End Try
+        End Try
+    End Sub
+
     Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(AllControls(child)))
     End Function
