@@ -45,6 +45,8 @@ Public Class UpdaterJobsTests
                                            ticks += 1
                                            ' No window manager under Xvfb: the window's activation (which loads it) is raised here.
                                            If ticks = 1 Then GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, New Object() {EventArgs.Empty})
+                                           ' A page loads behind the window's progress dialog: wait until it is gone.
+                                           If Application.OpenForms.Cast(Of Form)().Any(Function(open) open.GetType().Name = "ProcessStatusDialog") Then Return
                                            Dim pages As TabControl = window.Controls.Find("TaskActivityPageContainer", True).OfType(Of TabControl)().Single()
                                            Dim statistics As DataGridView = AllControls(pages.TabPages(0)).OfType(Of DataGridView)().First()
                                            If statistics.Rows.Count = 0 AndAlso ticks < 25 Then Return
