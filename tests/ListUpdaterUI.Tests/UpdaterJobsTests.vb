@@ -40,14 +40,18 @@ Public Class UpdaterJobsTests
             Using timer As New Timer()
                 timer.Interval = 200
                 AddHandler timer.Tick, Sub()
-                                           Dim window As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(open) open.GetType().Name = "TaskActivityForm")
+                                           Dim window As CredentialDialogs.TaskActivityForm = Application.OpenForms.OfType(Of CredentialDialogs.TaskActivityForm)().FirstOrDefault()
                                            If window Is Nothing OrElse tabs IsNot Nothing Then Return
                                            ticks += 1
-                                           ' No window manager under Xvfb: the window's activation (which loads it) is raised here.
-                                           If ticks = 1 Then GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, New Object() {EventArgs.Empty})
+                                           If ticks = 1 Then
+                                               ' No window manager under Xvfb: the window's activation (which loads it) is raised here.
+                                               GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, New Object() {EventArgs.Empty})
+                                               Return
+                                           End If
                                            ' A page loads behind the window's progress dialog: wait until it is gone.
                                            If Application.OpenForms.Cast(Of Form)().Any(Function(open) open.GetType().Name = "ProcessStatusDialog") Then Return
-                                           Dim pages As TabControl = window.Controls.Find("TaskActivityPageContainer", True).OfType(Of TabControl)().Single()
+                                           Dim pages As TabControl = window.TaskActivityPageContainer
+                                           If pages.TabPages.Count = 0 AndAlso ticks < 25 Then Return
                                            Dim statistics As DataGridView = AllControls(pages.TabPages(0)).OfType(Of DataGridView)().First()
                                            If statistics.Rows.Count = 0 AndAlso ticks < 25 Then Return
                                            statisticsRows = statistics.Rows.Count
@@ -186,6 +190,71 @@ Public Class UpdaterJobsTests
             Dim saved As TaskSettings = TaskSettings.CreateInstance("Contacts", "LibraryTaskTypeName")
             Assert.Equal("Staff.xml", saved.Lookup.UserTemplateName)
             Assert.Equal("", saved.Lookup.DomainTemplateName)
+        Finally
+            ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+            ErrorLog.ActiveErrorLogWriter = Nothing
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
+            Try
+                Directory.Delete(root, True)
+            Catch
+            End Try
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job 5, column mapping: the library wizard for a saved task, on its column mapping page, lists the mapping
+    ''' templates (the program's own, written on first use, and the default) and a row per mapped column (the lookup's
+    ''' metadata column Status to the list's Status); the template chosen there and the rows are kept in the task on Finish.
+    ''' </summary>
+    <Fact>
+    Public Sub ColumnMappingPageKeepsTheChosenTemplateAndTheMappedColumns()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "allListMapping_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(root)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", root)
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = root
+        Dim templates As String() = Nothing
+        Dim statusRow As String() = Nothing
+        Dim ticks As Integer = 0
+        Try
+            Dim task As TaskSettings = TaskSettings.CreateInstance("", "LibraryTaskTypeName")
+            task.TaskName = "Contacts"
+            task.ActionType = Pelvera.DocKIT.AllList.BaseActionType.Update
+            task.Metadata.Columns.Add("Status")
+            Assert.True(task.Save(True))
+
+            Using timer As New Timer()
+                timer.Interval = 300
+                AddHandler timer.Tick, Sub()
+                                           Dim wizard As TaskWizardForm = Application.OpenForms.OfType(Of TaskWizardForm)().FirstOrDefault()
+                                           If wizard Is Nothing Then Return
+                                           ticks += 1
+                                           If ticks = 1 Then
+                                               DirectCast(wizard.Navigator, INavigator).ActivateView("UpdateColumnMapping")
+                                               Return
+                                           End If
+                                           Dim page As UpdateViews.ColumnMapping = wizard.Controls.Find("ContainerPanel", True).Single().Controls.OfType(Of UpdateViews.ColumnMapping)().Single()
+                                           Select Case ticks
+                                               Case 2
+                                                   templates = page.columnMappingCombo.Items.Cast(Of String)().ToArray()
+                                                   page.columnMappingCombo.SelectedItem = "Default"
+                                               Case 3
+                                                   statusRow = {page.ControlPanel.Controls("cbosource1").Text, page.ControlPanel.Controls("cbotarget1").Text}
+                                                   DirectCast(wizard.Controls.Find("FinishButton", True).Single(), Button).PerformClick()
+                                               Case 10
+                                                   wizard.DialogResult = DialogResult.Cancel
+                                           End Select
+                                       End Sub
+                timer.Start()
+                Assert.True(ListUpdater.Startup.Run({"Contacts", "LibraryTaskTypeName"}))
+                timer.Stop()
+            End Using
+            Assert.Equal({"Default2", "Default"}, templates)
+            Assert.Equal({"Status", "Status"}, statusRow)
+            Assert.True(File.Exists(Path.Combine(root, "Config", "ColumnMappingTemplates", "Default2", "Default2.XML")))
+            Dim saved As TaskSettings = TaskSettings.CreateInstance("Contacts", "LibraryTaskTypeName")
+            Assert.Equal("Default", saved.Lookup.TemplateName)
+            Assert.Equal(MetadataOptions.ColumnMapping, saved.Lookup.MetadataOption)
+            Assert.Contains(saved.Metadata.columnMapping, Function(mapping) mapping.Source = "Status" AndAlso mapping.Target = "Status")
         Finally
             ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
             ErrorLog.ActiveErrorLogWriter = Nothing
