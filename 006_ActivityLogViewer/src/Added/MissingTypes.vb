@@ -89,9 +89,9 @@ Namespace Dialogs
 End Namespace
 
 Namespace Legacy
-    ''' <summary>Reads an activity log of the older format.</summary>
+    ''' <summary>Reads an activity log of the older format: 027's viewer ActivityExport.ActivityLogView under the name that the windows' checks use.</summary>
     Public Class LegacyLogViewer
-        Inherits AppEnvironmentHost.FormBase
+        Inherits ActivityExport.ActivityLogView
         Implements Core.ILogViewer
     End Class
 
@@ -104,10 +104,15 @@ Namespace Legacy
 End Namespace
 
 Namespace Loaders
-    ''' <summary>Reads an activity log of the current format.</summary>
+    ''' <summary>Reads an activity log of the current format: 027's viewer MappingWizard.ActivityLogExporter under the name that the window's checks use.</summary>
     Public Class LoaderLogViewer
-        Inherits AppEnvironmentHost.FormBase
+        Inherits MappingWizard.ActivityLogExporter
         Implements Core.ILogViewer
+
+        ''' <summary>The dialog sets the run's task name and type before it loads a page.</summary>
+        Public Sub New()
+            MyBase.New(String.Empty, String.Empty)
+        End Sub
     End Class
 End Namespace
 

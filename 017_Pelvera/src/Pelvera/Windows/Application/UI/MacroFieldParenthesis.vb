@@ -25,6 +25,7 @@ Namespace Pelvera.Windows.Application.UI
         Parenthesis = FlowerBraces
         ' and its ActivityExport MappingForm the square brackets so.
         Squares = SquareBrackets
+        IncludeAllParentheses = FlowerBraces
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
@@ -79,6 +80,10 @@ Namespace Pelvera.Windows.Application.UI
         SeparateThread = CreateNewThreadEverytime
         ' 027's App/Scheduling MoveFilesPage and 022's task activity window load their items so (a new thread).
         WorkerThread = CreateNewThreadEverytime
+        Worker = CreateNewThreadEverytime
+        MultipleThread = CreateNewThreadEverytime
+        ' 027's ImportForm runs its listings and its Add/Remove all/OK/Cancel work so (a new thread).
+        SingleThreadedApartment = CreateNewThreadEverytime
     End Enum
 
 End Namespace
