@@ -24,7 +24,8 @@ Namespace My.Resources
             Return NameOf([CSSToUpload])
         End Function
         Public Shared Function [CSSUploader](ParamArray args As Object()) As String
-            Return NameOf([CSSUploader])
+            ' A file dialog's filter (Wizard/Pages/PostMigrationSettingsPage's designer): its name as a valid filter.
+            Return NameOf([CSSUploader]) & "|*.*"
         End Function
         Public Shared Function [CSV](ParamArray args As Object()) As String
             Return NameOf([CSV])

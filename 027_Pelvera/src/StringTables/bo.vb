@@ -1935,7 +1935,8 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             Return NameOf([Г])
         End Function
         Public Shared Function [Ж](ParamArray args As Object()) As String
-            Return NameOf([Ж])
+            ' A file dialog's filter (Wizard/Pages/MappingLoadPage's designer): its name as a valid filter.
+            Return NameOf([Ж]) & "|*.*"
         End Function
         Public Shared Function [К](ParamArray args As Object()) As String
             Return NameOf([К])

@@ -36,7 +36,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
             End Set
         End Property
 
-        Public Property FieldsList As System.Collections.Generic.Dictionary(Of String, Pelvera.Dockit.Constants.FieldInformation) Implements ITaskcontext.FieldsList
+        Public Property FieldsList As System.Collections.Generic.Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection) Implements ITaskcontext.FieldsList
 
 #End Region
 
@@ -59,7 +59,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
         Protected Overrides Sub Initialize()
             ViewNames.AddLast(MetadataFileStep)
             ViewNames.AddLast(MappingLoadStep)
-            ViewNames.AddLast(ColumnMappingStep)
+            ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] ViewNames.AddLast(ColumnMappingStep)
             ViewNames.AddLast(FilterConditionsStep)
             ViewNames.AddLast(MappingStep)
             ViewNames.AddLast(FileOptionsStep)
@@ -102,9 +102,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                 Case MappingLoadStep
                     form = New MappingLoadPage(viewName, _taskSettings)
                 Case ColumnMappingStep
-                    form = New ColumnMappingPage(viewName, _taskSettings)
-                    form.Title = ColumnMappingStep
-                    form.Description = ColumnMappingDescription
+                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form = New ColumnMappingPage(viewName, _taskSettings)
+                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Title = ColumnMappingStep
+                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Description = ColumnMappingDescription
                 Case FilterConditionsStep
                     form = New FilterConditionsPage(viewName, _taskSettings)
                 Case MappingStep
@@ -217,7 +217,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                 _tasksettings = value
             End Set
         End Property
-        Public Property FieldsList As System.Collections.Generic.Dictionary(Of String, Pelvera.Dockit.Constants.FieldInformation) Implements ITaskcontext.FieldsList
+        Public Property FieldsList As System.Collections.Generic.Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection) Implements ITaskcontext.FieldsList
 #End Region
 
 #Region "Constructor"
@@ -239,7 +239,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
         ''' </summary>
         Protected Overrides Sub Initialize()
             ViewNames.AddLast(MappingLoadStep)
-            ViewNames.AddLast(ColumnMappingStep)
+            ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] ViewNames.AddLast(ColumnMappingStep)
             ViewNames.AddLast(FilterConditionsStep)
             ViewNames.AddLast(MappingStep)
             ViewNames.AddLast(FileVersionStatusStep)
@@ -256,9 +256,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                 Case MappingLoadStep
                     form = New MappingLoadPage(viewName, _tasksettings)
                 Case ColumnMappingStep
-                    form = New ColumnMappingPage(viewName, _tasksettings)
-                    form.Title = ColumnMappingStep
-                    form.Description = ColumnMappingDescription
+                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form = New ColumnMappingPage(viewName, _tasksettings)
+                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Title = ColumnMappingStep
+                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Description = ColumnMappingDescription
                 Case FilterConditionsStep
                     form = New FilterConditionsPage(viewName, _tasksettings)
                 Case MappingStep
