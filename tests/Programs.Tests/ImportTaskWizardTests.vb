@@ -125,7 +125,9 @@ Public Class ImportTaskWizardTests
             Sub(page)
                 Select Case page.GetType().Name
                     Case "FillInFieldPage"
-                        ' The metadata file is chosen through the page's Browse button, then loaded.
+                        ' The metadata file is chosen through the page's Browse button, then loaded. The file dialog opens in
+                        ' the test's folder (else in the last folder it remembers, which an earlier run may have deleted).
+                        CType(page, App.Credentials.FillInFieldPage).FileDialog.InitialDirectory = _root
                         CType(Find(page, "btnBrowseCSV"), Button).PerformClick()
                     Case "SettingsPage"
                         Find(page, "TaskNameBox").Text = "Quarterly reports"
