@@ -122,82 +122,58 @@ End Namespace
 Namespace __n4048d5bc801d08858d6bc65e
 
     ''' <summary>
-    ''' The destination tree of ImportForm: the destination web (its connection and URL set by the dialog) as the root, its
-    ''' document libraries below it; each node with its address and kind. The other setters are the settings its designer
-    ''' sets.
+    ''' The destination tree of ImportForm: 032's SPTreeView under the other version's hashed names. The setters its
+    ''' designer calls feed SPTreeView's properties (in the designer's order: EnableFolderCaching, EnumerationLevel,
+    ''' LoadLibrariesOnly, RequestManager, RootUrl, SearchQuery, SearchServiceType, ShowByTitle, SubView,
+    ''' UsePortalAreaHierarchy, ViewID, ViewQuery); the load call is its Load. Its nodes are SPTreeNode
+    ''' (032 Added/SPTreeNode.For027.vb).
     ''' </summary>
     Public Class DestinationTreeControl
-        Inherits System.Windows.Forms.TreeView
+        Inherits Pelvera.SharePoint.Remoting.UI.SPTreeView
 
-        Private _connection As Pelvera.Dockit.WebRequestManager
-        Private _siteUrl As String
-
+        ''' <summary>The connection of the destination web (its request manager).</summary>
         Public Sub MqhWXZ(ByVal connection As Pelvera.Dockit.WebRequestManager)
-            _connection = connection
+            RequestManager = If(connection Is Nothing, Nothing, connection.Connection)
         End Sub
 
         Public Sub GC2DiZ(ByVal siteUrl As String)
-            _siteUrl = siteUrl
+            RootUrl = siteUrl
         End Sub
 
-        ''' <summary>Builds the tree: the web at the site URL and its document libraries.</summary>
         Public Sub JCBgP()
-            Nodes.Clear()
-            If String.IsNullOrEmpty(_siteUrl) Then Return
-            Dim root As New DestinationTreeNode(_siteUrl, _siteUrl, SPTreeNodeType.Web, Nothing)
-            Dim message As String = String.Empty
-            Dim web As Pelvera.Dockit.Web = If(_connection Is Nothing, Nothing, _connection.GetFileObject(_siteUrl, message, Nothing))
-            If web IsNot Nothing Then
-                For Each library As Pelvera.Dockit.RemoteList In web.Lists
-                    root.Nodes.Add(New DestinationTreeNode(library.GetTitle(), library.Url, SPTreeNodeType.Library, library))
-                Next
-            End If
-            Nodes.Add(root)
+            Load()
         End Sub
 
         Public Sub __n5b3bc4ff08242e682b03ace2(ByVal value As Boolean)
+            EnableFolderCaching = value
         End Sub
         Public Sub __n28037c1f7176de1941f676c2(ByVal value As SPTreeNodeType)
+            EnumerationLevel = value
         End Sub
         Public Sub FzLDM(ByVal value As Boolean)
+            LoadLibrariesOnly = value
         End Sub
-        Public Sub RtmUD(ByVal value As Object)
+        Public Sub RtmUD(ByVal value As Pelvera.SharePoint.Remoting.Search.Query)
+            SearchQuery = value
         End Sub
         Public Sub __n27e03bbd2377fa512d8f760a(ByVal value As Pelvera.SharePoint.Remoting.Search.SearchServiceType)
+            SearchServiceType = value
         End Sub
         Public Sub __n7ab579353be6d561b54de78a(ByVal value As Boolean)
+            ShowByTitle = value
         End Sub
-        Public Sub __n8c7fdb8f4a50d07b6c9a31e4(ByVal value As Object)
+        Public Sub __n8c7fdb8f4a50d07b6c9a31e4(ByVal value As SPListView)
+            SubView = value
         End Sub
         Public Sub L5Uc6Z(ByVal value As Boolean)
+            UsePortalAreaHierarchy = value
         End Sub
         Public Sub wEZHe(ByVal value As Guid)
+            ViewID = value
         End Sub
-        Public Sub __n92d17b2c42917ee9d4c95b4a(ByVal value As Object)
+        Public Sub __n92d17b2c42917ee9d4c95b4a(ByVal value As Pelvera.SharePoint.Remoting.SPQuery)
+            ViewQuery = value
         End Sub
-    End Class
-
-    ''' <summary>A node of the destination tree: the web or a library, with its address.</summary>
-    Public Class DestinationTreeNode
-        Inherits System.Windows.Forms.TreeNode
-
-        Public ReadOnly __nf709115adf08c2bcdd76ebee As SPTreeNodeType
-        Private ReadOnly _url As String
-
-        Public Sub New(ByVal text As String, ByVal url As String, ByVal kind As SPTreeNodeType, ByVal library As Pelvera.Dockit.RemoteList)
-            MyBase.New(text)
-            _url = url
-            __nf709115adf08c2bcdd76ebee = kind
-            Me.Library = library
-        End Sub
-
-        ''' <summary>The library the node stands for (Nothing for the web).</summary>
-        Public ReadOnly Property Library As Pelvera.Dockit.RemoteList
-
-        ''' <summary>The node's address.</summary>
-        Public Function __na125081a0ea7a5c88b26f709() As String
-            Return _url
-        End Function
     End Class
 
 End Namespace
@@ -289,12 +265,8 @@ Namespace SharePointConnection
             Dim destinationPath As String = CStr(Me.Invoke(New ResultDelegate(Of String)(Function() DestinationURLTextBox.Text.Trim())))
             If Not ValidateSourcePath(destinationPath) Then Return
             Dim library As Pelvera.Dockit.RemoteList = Nothing
-            Dim selected As __n4048d5bc801d08858d6bc65e.DestinationTreeNode = TryCast(Me.Invoke(New ResultDelegate(Of TreeNode)(Function() DestinationTreeView.SelectedNode)), __n4048d5bc801d08858d6bc65e.DestinationTreeNode)
-            If selected IsNot Nothing AndAlso String.Equals(selected.__na125081a0ea7a5c88b26f709(), destinationPath, StringComparison.OrdinalIgnoreCase) Then library = selected.Library
-            If library Is Nothing Then
-                Dim typed As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a = _web.Ifpm9(destinationPath)
-                If typed IsNot Nothing Then library = typed.Library
-            End If
+            Dim typed As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a = _web.Ifpm9(destinationPath)
+            If typed IsNot Nothing Then library = typed.Library
             Dim listID As String = If(library Is Nothing, String.Empty, library.GetID().ToString())
             Dim listTitle As String = If(library Is Nothing, String.Empty, library.GetTitle())
             Dim sources As New List(Of String)
