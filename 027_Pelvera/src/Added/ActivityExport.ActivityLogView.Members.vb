@@ -9,13 +9,53 @@ Namespace ApplicationHost
 End Namespace
 
 Namespace ReportData
-    ''' <summary>A page of the activity-log dialog as these files name it (the dialog shows GridContainer pages).</summary>
+    ''' <summary>
+    ''' A page of the activity-log dialog as these files name it: part 020's grid page as the dialog's page type
+    ''' (WizardFramework.GridContainer, 020 Added/WizardFramework.GridContainer.For027.cs).
+    ''' </summary>
     Public Class GridHostControl
-        Inherits WizardFramework.GridContainer
+        Inherits ActivityViews.ActivityPageView
+        Implements WizardFramework.GridContainer
 
         Public Sub New(ByVal name As String)
             MyBase.New(name)
         End Sub
+
+        Public ReadOnly Property PageViewName() As String Implements Pelvera.DocKIT.Controls.IActivityPageView.PageViewName
+            Get
+                Return CType(Me, ActivityViews.IWizardPage).PageViewName
+            End Get
+        End Property
+
+        Public Property Description() As String Implements Pelvera.DocKIT.Controls.IActivityPageView.Description
+            Get
+                Return CType(Me, ActivityViews.IWizardPage).Description
+            End Get
+            Set(ByVal value As String)
+                CType(Me, ActivityViews.IWizardPage).Description = value
+            End Set
+        End Property
+
+        Public Property IsLoaded() As Boolean Implements Pelvera.DocKIT.Controls.IActivityPageView.IsLoaded
+            Get
+                Return CType(Me, ActivityViews.IWizardPage).IsLoaded
+            End Get
+            Set(ByVal value As Boolean)
+                CType(Me, ActivityViews.IWizardPage).IsLoaded = value
+            End Set
+        End Property
+
+        Public ReadOnly Property View() As Object Implements Pelvera.DocKIT.Controls.IActivityPageView.View
+            Get
+                Return CType(Me, ActivityViews.IWizardPage).View
+            End Get
+        End Property
+
+        Public ReadOnly Property ContentView() As Object Implements Pelvera.DocKIT.Controls.IActivityPageView.ContentView
+            Get
+                Return CType(Me, ActivityViews.IWizardPage).ContentView
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -1,8 +1,8 @@
-' The activity-log contracts of the importer's other version (AppEnvironmentHost.*, WizardFramework.GridContainer),
-' missing from the first commit, written from their callers: ActivityExport.ActivityLogItem implements the entry,
-' SharePointConnection.ActivityLogDialog shows it with a viewer, and the viewers derive from FormBase. Where part
-' 020 holds the same contract under its own name (ITaskHistory, ITaskActivityController, ITaskActivityViewer,
-' ActivityViews.ActivityPageView), these inherit it.
+' The activity-log contracts of the importer's other version (AppEnvironmentHost.*), missing from the first commit,
+' written from their callers: ActivityExport.ActivityLogItem implements the entry, SharePointConnection.ActivityLogDialog
+' shows it with a viewer, and the viewers derive from FormBase. Where part 020 holds the same contract under its own
+' name (ITaskHistory, ITaskActivityController, ITaskActivityViewer), these inherit it. The dialog's page type,
+' WizardFramework.GridContainer, is in 020 (Added/WizardFramework.GridContainer.For027.cs).
 Imports Pelvera.Windows.Application.UI
 
 Namespace AppEnvironmentHost
@@ -103,56 +103,6 @@ Namespace AppEnvironmentHost
         Public Shared Function DirectoryPath() As String
             Return AppDomain.CurrentDomain.BaseDirectory
         End Function
-    End Class
-
-End Namespace
-
-Namespace WizardFramework
-
-    ''' <summary>A page of the activity-log dialog: part 020's grid page under the name that these files call.</summary>
-    Public Class GridContainer
-        Inherits ActivityViews.ActivityPageView
-        Implements Pelvera.DocKIT.Controls.IActivityPageView
-
-        Public Sub New(ByVal name As String)
-            MyBase.New(name)
-        End Sub
-
-        Public ReadOnly Property PageViewName() As String Implements Pelvera.DocKIT.Controls.IActivityPageView.PageViewName
-            Get
-                Return CType(Me, ActivityViews.IWizardPage).PageViewName
-            End Get
-        End Property
-
-        Public Property Description() As String Implements Pelvera.DocKIT.Controls.IActivityPageView.Description
-            Get
-                Return CType(Me, ActivityViews.IWizardPage).Description
-            End Get
-            Set(ByVal value As String)
-                CType(Me, ActivityViews.IWizardPage).Description = value
-            End Set
-        End Property
-
-        Public Property IsLoaded() As Boolean Implements Pelvera.DocKIT.Controls.IActivityPageView.IsLoaded
-            Get
-                Return CType(Me, ActivityViews.IWizardPage).IsLoaded
-            End Get
-            Set(ByVal value As Boolean)
-                CType(Me, ActivityViews.IWizardPage).IsLoaded = value
-            End Set
-        End Property
-
-        Public ReadOnly Property View() As Object Implements Pelvera.DocKIT.Controls.IActivityPageView.View
-            Get
-                Return CType(Me, ActivityViews.IWizardPage).View
-            End Get
-        End Property
-
-        Public ReadOnly Property ContentView() As Object Implements Pelvera.DocKIT.Controls.IActivityPageView.ContentView
-            Get
-                Return CType(Me, ActivityViews.IWizardPage).ContentView
-            End Get
-        End Property
     End Class
 
 End Namespace

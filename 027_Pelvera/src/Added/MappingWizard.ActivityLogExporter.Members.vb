@@ -17,7 +17,7 @@ Namespace Contracts
         Implements Pelvera.DocKIT.ITaskActivityViewer
 
         ''' <summary>The viewer's pages in the order the dialog shows them (a page left Nothing is not shown).</summary>
-        Protected NodeContentObjects As List(Of Controls2.GridContainer)
+        Protected NodeContentObjects As List(Of WizardFramework.GridContainer)
         ''' <summary>Set by CancelLoad; the loaders and exports stop at their next row.</summary>
         Protected CancelRequested As Boolean
         Protected LogLoaded As Boolean
@@ -114,15 +114,17 @@ Namespace MappingWizard
     Partial Public Class ActivityLogExporter
 
         ' The pages, as the constructor creates them (the error list page is created with the viewer).
-        Private ImportingSummaryMessageNode As SummaryGridView
-        Private ErrorListNode As Controls2.GridContainer = New Controls2.GridContainer(ResourceStrings.ErrorListViewName())
-        Private PrimaryGridHost As FilteredGridView
-        Private SecondaryGridHost As FilteredGridView
-        Private ReportBrowserNode As BrowserView
-        Private SettingsBrowserNode As BrowserView
-        Private ProgressNode As Controls2.GridContainer
+        ' They are 020's pages (SummaryGridView, FilteredGridView and BrowserView are project aliases of ActivityPageView2,
+        ' FilterableActivityPageView and ActivityPageBrowserView), held as the interfaces whose members the files call.
+        Private ImportingSummaryMessageNode As ActivityViews.IBannerPage
+        Private ErrorListNode As WizardFramework.GridContainer = New ActivityViews.ActivityPageView2(ResourceStrings.ErrorListViewName())
+        Private PrimaryGridHost As ActivityViews.IValidationPage
+        Private SecondaryGridHost As ActivityViews.IValidationPage
+        Private ReportBrowserNode As WizardFramework.GridContainer
+        Private SettingsBrowserNode As WizardFramework.GridContainer
+        Private ProgressNode As WizardFramework.GridContainer
         ''' <summary>The page of the users' and groups' permission report (LoadActivityLog); no page of the viewer is it.</summary>
-        Private ReportGridContainer As Controls2.GridContainer
+        Private ReportGridContainer As WizardFramework.GridContainer
         Private _reportId As Integer
         Private PrimaryGrid As DataGridView
         Private SecondaryGrid As DataGridView
@@ -142,21 +144,21 @@ Namespace MappingWizard
         Private SummaryCheck As ToolStripButton
 
         ''' <summary>The summary page, as PopulateActivityGrid names it.</summary>
-        Private ReadOnly Property cao() As Controls2.GridContainer
+        Private ReadOnly Property cao() As WizardFramework.GridContainer
             Get
                 Return ImportingSummaryMessageNode
             End Get
         End Property
 
         ''' <summary>The error list page, as LoadActivityLog2 names it.</summary>
-        Private ReadOnly Property designLogsControl() As Controls2.GridContainer
+        Private ReadOnly Property designLogsControl() As WizardFramework.GridContainer
             Get
                 Return ErrorListNode
             End Get
         End Property
 
-        Private Function CreateProgressNode() As Controls2.GridContainer
-            Return New Controls2.GridContainer(ResourceStrings.ProcessCompleted())
+        Private Function CreateProgressNode() As WizardFramework.GridContainer
+            Return New ActivityViews.ActivityPageView2(ResourceStrings.ProcessCompleted())
         End Function
 
         Public Overrides Function CanSaveAs() As Boolean
@@ -294,7 +296,7 @@ Namespace MappingWizard
             ShowDocument(SettingsBrowserNode, ActivityLogPath & ResourceStrings.SettingsViewName())
         End Sub
 
-        Private Sub ShowDocument(ByVal page As BrowserView, ByVal fileName As String)
+        Private Sub ShowDocument(ByVal page As WizardFramework.GridContainer, ByVal fileName As String)
             Dim browser As WebBrowser = DirectCast(page.ContentView, WebBrowser)
             If IO.File.Exists(fileName) Then
                 browser.DocumentText = IO.File.ReadAllText(fileName)
@@ -340,4 +342,23 @@ Namespace MappingWizard
 #End Region
 
     End Class
+
+    ''' <summary>The grid helpers the error-list loader calls on its page (LoadActivityLog2).</summary>
+    Friend Module ActivityPageGridHelpers
+
+        ''' <summary>The window's colour behind the rows.</summary>
+        <System.Runtime.CompilerServices.Extension()>
+        Public Sub SetBackGroundColor(ByVal page As WizardFramework.GridContainer, ByVal grid As DataGridView)
+            grid.BackgroundColor = Color.FromKnownColor(KnownColor.Window)
+        End Sub
+
+        ''' <summary>Ends the grid's update (the painting lock) and sizes its columns to their content.</summary>
+        <System.Runtime.CompilerServices.Extension()>
+        Public Sub EndUpdate(ByVal page As WizardFramework.GridContainer, ByVal grid As DataGridView)
+            If grid Is Nothing Then Return
+            Pelvera.DMS.GridView.EndUpdate(grid)
+            Pelvera.DMS.GridView.ResizeGridView(grid)
+        End Sub
+
+    End Module
 End Namespace

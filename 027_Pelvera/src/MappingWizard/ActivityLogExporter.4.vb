@@ -508,7 +508,7 @@ Partial Public Class ActivityLogExporter
 
     Private Sub ApplyColumnVisibilityFromViewSelector(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim listItemGrid As DataGridView = CType(CType(PrimaryGridHost, Controls2.GridContainer).ContentView, DataGridView)
+            Dim listItemGrid As DataGridView = CType(CType(PrimaryGridHost, GridContainer).ContentView, DataGridView)
             ' In VB, comparison binds tighter than Not, so this means the task is neither the
             ' workflow task nor the scheme task. Those two task types keep the grid as it is.
             If Not TaskType = ResourceStrings.AddWorkflowOp() And Not TaskType = ResourceStrings.SchemeNameOp() Then
@@ -540,7 +540,7 @@ Partial Public Class ActivityLogExporter
     Private Sub ApplyColumnVisibilityFromSecondSelector(ByVal sender As Object, ByVal e As EventArgs)
         Try
             ' The same rules as the primary grid apply to the secondary grid and its own selector.
-            Dim listItemGrid As DataGridView = CType(CType(SecondaryGridHost, Controls2.GridContainer).ContentView, DataGridView)
+            Dim listItemGrid As DataGridView = CType(CType(SecondaryGridHost, GridContainer).ContentView, DataGridView)
             If Not TaskType = ResourceStrings.AddWorkflowOp() And Not TaskType = ResourceStrings.SchemeNameOp() Then
 
                 Dim intIndex1 As Boolean = (SecondaryViewSelector.SelectedIndex = 1)
