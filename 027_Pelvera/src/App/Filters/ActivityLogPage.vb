@@ -24,7 +24,7 @@ Partial Public Class ActivityLogPage
 
 
 #Region " Methods "
-    Public Sub LoadActivityLogViewerDialog(ByVal controller As AppEnvironmentHost.IActivityLogController, ByVal viewer As AppEnvironmentHost.IActivityLogViewer)
+    Public Sub LoadActivityLogViewerDialog(ByVal controller As AppEnvironmentHost.IActivityLogController, ByVal viewer As AppEnvironmentHost.IActivityLogViewer) Implements AppEnvironmentHost.IActivityLogEntry.LoadActivityLogViewerDialog
         Dim dlg As New SharePointConnection.ActivityLogDialog(controller, viewer)
         dlg.Text = Pelvera.DocKIT.UIManagement.Resources.Caption.ACTIVITYLOGDIALOGCAPTIONS
         dlg.BannerText = Pelvera.DocKIT.UIManagement.Resources.Messages.ACTIVITYLOG
@@ -148,7 +148,7 @@ Partial Public Class ActivityLogPage
         ' 25h 3m 4s run shows as 1, 3, 4.
         logViewerDataInput = New ActivityExport.ActivityLogItem(activityLogFile, activityLogFormat, startTimeText, endTimeText, _
                                                              String.Format(Messages.EMAILTEST_RESULT_STATISTICS_DURATION, elapsedTime.Hours, elapsedTime.Minutes, elapsedTime.Seconds), _
-                                                             outputPath, resultMessage)
+                                                             resultMessage, outputPath)
 
         LoadActivityLogViewerDialog(logViewerDataInput, logViewer)
     End Sub
