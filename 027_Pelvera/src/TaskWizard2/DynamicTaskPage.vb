@@ -40,7 +40,7 @@ Public Class DynamicTaskPage
             AddPage(_resultPage)
             AddPage(_filterPage)
             AddPage(_settingsPage)
-            ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
+            AddPage(New ActivityLogPage())
         ElseIf taskType = TaskWizard.UiText.eyj() Then
             _taskPage = New TaskPage(True, False)
             AddPage(_taskPage)
@@ -48,7 +48,7 @@ Public Class DynamicTaskPage
             AddPage(_resultPage)
             AddPage(_filterPage)
             AddPage(_settingsPage)
-            ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
+            AddPage(New ActivityLogPage())
         ElseIf taskType = TaskWizard.UiText.dch() Then
             ' This type gets TaskPage(True, True) and migration options in place of the result
             ' page; the two branches above build the same sequence.
@@ -58,7 +58,7 @@ Public Class DynamicTaskPage
             AddPage(New MigrationOptionsPage(_taskSettings))
             AddPage(_filterPage)
             AddPage(_settingsPage)
-            ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
+            AddPage(New ActivityLogPage())
         End If
     End Sub
 

@@ -36,7 +36,7 @@ Friend Class MainTaskPage
         AddPage(New FileOptionsPage(_taskSettings))
         AddPage(_filterPage)
         AddPage(_settingsPage)
-        ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
+        AddPage(New ActivityLogPage())
     End Sub
 
     ''' <summary>

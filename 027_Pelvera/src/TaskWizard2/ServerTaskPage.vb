@@ -37,7 +37,7 @@ Friend Class ServerTaskPage
         AddPage(New FileOptionsPage(_taskSettings))
         AddPage(_filterPage)
         AddPage(_settingsPage)
-        ' [waits on an App/Filters page, not built yet] AddPage(New ActivityLogPage())
+        AddPage(New ActivityLogPage())
     End Sub
 
     Public Overrides Sub SetDirty(ByVal page As WizardFramework.WizardPageBase)
