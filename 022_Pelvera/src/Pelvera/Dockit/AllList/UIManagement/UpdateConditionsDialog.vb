@@ -657,7 +657,7 @@ Public Class UpdateConditionsDialog
         InvalidateValueText()
     End Sub
 
-    Private Sub gcbFieldcombo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub gcbFieldcombo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles gcbFieldcombo.SelectionChangeCommitted
         Dim _fieldinfo As FieldInfo = DirectCast(gcbFieldcombo.SelectedItem, FieldInfo)
         Dim fieldName As String = _fieldinfo.FieldName.ToLower
         ' Date fields get the relational operators without the like operators. Choice fields and
