@@ -8,5 +8,12 @@ namespace Pelvera.DocKIT.Controls
         {
             return LoadTemplate(templateName);
         }
+
+        /// <summary>
+        /// True when the last CreateInstance found the template saved (027's metadata column-mapping page,
+        /// Wizard/Pages/ColumnMappingPage, copies only a saved template into the task).
+        /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public static bool IsSavedExistingTemplate { get; set; }
     }
 }

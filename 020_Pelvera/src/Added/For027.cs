@@ -7,6 +7,7 @@ namespace Pelvera.DocKIT.Controls
         /// <summary>The saved template of that name, or a new one; the O365 flag chooses no other store here.</summary>
         public static MappingSettings CreateInstance(string templateName, bool isO365Template)
         {
+            IsSavedExistingTemplate = templateName != "" && TemplateExists(templateName);
             return LoadTemplate(templateName);
         }
 

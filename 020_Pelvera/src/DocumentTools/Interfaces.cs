@@ -155,7 +155,15 @@ namespace Pelvera.DocKIT.Controls
         Overwrite,
         Preserve,
         // 027's wizard mapping page (App/Filters/ColumnMappingPage) names the name from metadata so.
-        Metadata = FromMetadata
+        Metadata = FromMetadata,
+        // 027's metadata column-mapping page (Wizard/Pages/ColumnMappingPage, its MetadataNameOptions) names the name's
+        // source by the group of its first row: nothing chosen, the metadata file, the file's properties, a function,
+        // a custom property; its GetDefaultValues reads a saved option back to the same group.
+        FX = UseDefault, Blank = UseDefault, Previous = Specified,
+        DigitalbriefcaseCustoms = FromMetadata, UseColumnName = FromMetadata, FileNameWithExtension = FromMetadata,
+        FileProperties = FromSummaryProperty, FileNameWithoutExtension = FromSummaryProperty,
+        BatchScanCustoms = Usefunction, ExtractNameFromContent = Usefunction,
+        CustomMetadata = FromCustomProperty, UseCustomProperty = FromCustomProperty
     }
 
     /// <summary>

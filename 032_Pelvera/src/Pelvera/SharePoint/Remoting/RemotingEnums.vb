@@ -358,6 +358,8 @@ Namespace Pelvera.SharePoint.Remoting
         ' The short names the migrator engine (018) compares a server's family with.
         SP2007 = SharePoint2007
         SP2010 = SharePoint2010
+        ' 027's metadata column-mapping page (Wizard/Pages/ColumnMappingPage) names the 2010 family so.
+        SPVersion2010 = SharePoint2010
         SP2013 = SharePoint2013
         MOSS2007 = SharePoint2007
         Sps2010 = SharePoint2010

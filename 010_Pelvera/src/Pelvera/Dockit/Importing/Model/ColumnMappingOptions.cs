@@ -7,6 +7,8 @@ namespace Pelvera.Dockit.Importing.Model
 		ImportWithoutMapping,
 		// 027's wizard mapping page (App/Filters/ColumnMappingPage): the default template, or another named one.
 		ColumnMapping = UseDefault,
-		AlternateProperty = UseMappingTemplate
+		AlternateProperty = UseMappingTemplate,
+		// 027's metadata column-mapping page (Wizard/Pages/ColumnMappingPage): the task's own mapped columns, by name.
+		DefaultColumnName = UseDefault
 	}
 }

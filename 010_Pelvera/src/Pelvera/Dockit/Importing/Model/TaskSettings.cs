@@ -72,6 +72,7 @@ namespace Pelvera.Dockit.Importing.Model
             base.GenerateStructure();
             Dataset.Tables.Add(_incrementalMigrationDetails.Table);
             Dataset.Tables.Add(_details);
+            Dataset.Tables.Add(MappingMetadata.MappingColumns);
             AddRunnerTables();
         }
 

@@ -9,5 +9,7 @@ Public Enum ColumnFrom
     UseFunction ' User function
     Specific
     CustomProperties
+    ' The column-mapping page's name for a row that takes its value from no source (SharePoint's default).
+    None = SPDefault
 End Enum
 End Namespace

@@ -11,7 +11,6 @@ Imports Pelvera.Dockit.Importing.Model
 Imports System.Collections.ObjectModel
 Imports System.ComponentModel
 Imports Pelvera.DMS
-Imports Pelvera.DMS.Controls
 Imports Pelvera.Dockit.UIManagement.Dialogs
 
 Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
@@ -317,20 +316,20 @@ Partial Public Class ColumnMappingPage
                     columnMappingCombo.Items.Clear()
                     columnMappingCombo.Items.Add(NewTemplateStr)
                     If IO.Directory.Exists(TaskManager.ColumnMappingFolderPath) Then
-                        Dim list As String() = IO.Directory.GetDirectories(TaskManager.ConfigFolderPath & ConfigFolderName)
+                        Dim list As String() = System.IO.Directory.GetDirectories(TaskManager.ConfigFolderPath & ConfigFolderName)
                         If list.Length > 0 Then
                             For Each FolderName In list
                                 ' FileInfo is used only for Name, the last segment of the folder
                                 ' path.
-                                Dim fol As New IO.FileInfo(FolderName)
+                                Dim fol As New System.IO.FileInfo(FolderName)
                                 If String.Equals(fol.Name, BasicTemplate, StringComparison.InvariantCultureIgnoreCase) Then
                                     ' The basic template goes to index 1, straight after the
                                     ' new-template entry. Removing the extension means a folder
                                     ' "Sales.v2" is listed as "Sales".
-                                    columnMappingCombo.Items.Insert(1, IO.Path.GetFileNameWithoutExtension(fol.Name))
+                                    columnMappingCombo.Items.Insert(1, System.IO.Path.GetFileNameWithoutExtension(fol.Name))
                                 Else
                                     'Adding all other templates apart from basic template to the drop down
-                                    columnMappingCombo.Items.Add(IO.Path.GetFileNameWithoutExtension(fol.Name))
+                                    columnMappingCombo.Items.Add(System.IO.Path.GetFileNameWithoutExtension(fol.Name))
                                 End If
                             Next
                         End If

@@ -7,7 +7,6 @@ Imports System
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.DMS
 Imports System.Windows
-Imports Pelvera.DMS.Controls
 Imports System.Collections
 Imports System.ComponentModel
 Imports System.IO

@@ -9,7 +9,6 @@ Imports Pelvera.Dockit.Importing.Model
 Imports Pelvera.Dockit.UIManagement.Dialogs
 Imports Pelvera.Dockit.UIManagement.Wizard
 Imports Pelvera.DMS.Auth
-Imports Pelvera.DMS.Controls
 Imports Pelvera.Windows.Application.F1
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.Windows.Application.UI.Dialogs
