@@ -14,14 +14,14 @@ Public Class DynamicTaskPage
     Private _filterPage As AdvancedFilterPage
     Private _settingsPage As SettingsPage
     Private _resultPage As ResultPage
-    ' [waits on an App/Filters page, not built yet] Private _excelMetadataPage As ExcelMetadataPage
+    Private _excelMetadataPage As ExcelMetadataPage
 
     Friend Sub New(ByVal settings As ImportModel.ContentSource)
         _taskSettings = settings
     End Sub
 
     Public Overrides Sub Initialize()
-        ' [waits on an App/Filters page, not built yet] _excelMetadataPage = New ExcelMetadataPage(False, TaskWizard.UiText.flp())
+        _excelMetadataPage = New ExcelMetadataPage(False, TaskWizard.UiText.flp())
         _filterPage = New AdvancedFilterPage()
         _settingsPage = New SettingsPage(_taskSettings)
         _resultPage = New ResultPage(_taskSettings)
