@@ -4,10 +4,10 @@ Imports Pelvera.Dockit.UIManagement.Wizard.Navigators
 Imports Pelvera.Windows.Application.Logging
 
 ''' <summary>
-''' Job 2 of the importer: the quick/blank and metadata-file wizards (Wizard/Navigators) as a task manager command opens
-''' them: the task and the session (TaskWizard.TaskConfigurator) handed to the host (Wizard.WizardContainer) with the
-''' navigator of the wizard, ShowDialog. A timer drives the modal wizard as a user would (the page's boxes, Next, then
-''' Finish on the last page); the saved task is read back from the tasks folder.
+''' Job 2 of the importer: the quick/blank, OneDrive and metadata-file wizards (Wizard/Navigators) as a task manager
+''' command opens them: the task and the session (TaskWizard.TaskConfigurator) handed to the host
+''' (Wizard.WizardContainer) with the navigator of the wizard, ShowDialog. A timer drives the modal wizard as a user
+''' would (the page's boxes, Next, then Finish on the last page); the saved task is read back from the tasks folder.
 ''' </summary>
 Public Class ImportNavigatorsTests
     Implements IDisposable
@@ -144,6 +144,28 @@ Public Class ImportNavigatorsTests
         Assert.DoesNotContain("FileOptionsPage", pages)
         Assert.Equal("TaskSettingsPage", pages(pages.Count - 1))
         Assert.True(New TaskSettings("Nightly records", TaskTypes.MigrationTask).IncrementalMigrationDetails.PerformIncrementalMigration)
+    End Sub
+
+    <Fact>
+    Public Sub OneDriveWizardSavesTheTaskWithItsAdminCenter()
+        Dim task As New TaskSettings("", TaskTypes.SharepointOnlineImport)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "", .TaskType = TaskTypes.SharepointOnlineImport, .ISNewTask = True, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+
+        Dim result As DialogResult = RunWizard(task, session, Function(panel) New OneDriveBlankTaskNavigator(panel, task),
+            Sub(page)
+                Select Case page.GetType().Name
+                    Case "OneDriveURLSelectionPage"
+                        Find(page, "AdminCenterUrlTextBox").Text = "https://contoso-admin.example.com/"
+                    Case "TaskSettingsPage"
+                        EnterTaskSettings(page, "OneDrive handover")
+                End Select
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(New String() {"OneDriveURLSelectionPage", "ItemsSelectionPage", "MappingLoadPage", "MappingPage", "FileOptionsPage",
+                                   "TaskSettingsPage"}, pages)
+        Assert.Equal("https://contoso-admin.example.com", New TaskSettings("OneDrive handover", TaskTypes.SharepointOnlineImport).Site.AdminCenterURL)
     End Sub
 
     <Fact>

@@ -1,7 +1,8 @@
-' Written from their callers: the three pages of the Wizard/Navigators wizards that no file of the first commit holds
-' under any name in this version (BlankTaskNavigator: URLSelectionPage, ItemsSelectionPage; MetadataFileNavigator:
-' BatchFilePage). Plain pages on the wizard's FormView with the transitions the built Wizard/Pages have, each editing
-' the task's part the navigators and the later pages read: the destination site (Site.URL), the incremental choice the
+' Written from their callers: the pages of the Wizard/Navigators wizards that no file of the first commit holds under
+' any name in this version (BlankTaskNavigator: URLSelectionPage, ItemsSelectionPage; MetadataFileNavigator and
+' OneDriveMetadataFileNavigator: BatchFilePage; OneDriveBlankTaskNavigator: OneDriveURLSelectionPage). Plain pages on the wizard's FormView with the transitions the built Wizard/Pages have, each editing
+' the task's part the navigators and the later pages read: the destination site (Site.URL; for OneDrive the admin
+' center, Site.AdminCenterURL), the incremental choice the
 ' navigators read after the items page changed (IncrementalMigrationDetails), the batch file (BatchFile) that the
 ' mapping load page offers as metadata. Their texts are the wizard's resource keys (placeholders: their own names).
 Imports Pelvera.Dockit.Importing.Model
@@ -34,6 +35,26 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
         Private Sub New()
         End Sub
     End Class
+
+    ''' <summary>
+    ''' The steps of the OneDrive wizards (OneDriveBlankTaskNavigator, OneDriveMetadataFileNavigator), which name them
+    ''' dialogs.Step... (view names, titles and descriptions: placeholders).
+    ''' </summary>
+    Public Module OneDriveWizardSteps
+        Public Const Steponedrivewebtargetselection As String = NameOf(Steponedrivewebtargetselection)
+        Public Const StepSharePointOnlineMetaDdataWebFileOrFolderSelection As String = NameOf(StepSharePointOnlineMetaDdataWebFileOrFolderSelection)
+        Public Const StepSelectItems As String = NameOf(StepSelectItems)
+        Public Const StepSelectedSource As String = NameOf(StepSelectedSource)
+        Public Const StepLoadingMapping As String = NameOf(StepLoadingMapping)
+        Public Const StepColumnMapping As String = NameOf(StepColumnMapping)
+        Public Const StepRules As String = NameOf(StepRules)
+        Public Const StepOneDrive As String = NameOf(StepOneDrive)
+        Public Const StepCustomizeListDescriptor As String = NameOf(StepCustomizeListDescriptor)
+        Public Const StepSettings As String = NameOf(StepSettings)
+        Public Const descripcolumnmapp As String = NameOf(descripcolumnmapp)
+        Public Const StepBatchFileTitle_SharePoint As String = NameOf(StepBatchFileTitle_SharePoint)
+        Public Const StepBatchFiledescription_SharePoint As String = NameOf(StepBatchFiledescription_SharePoint)
+    End Module
 
 End Namespace
 
@@ -129,6 +150,43 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
         Public Overrides Sub Save()
             If IsDirty Then Navigator.IsDirty = True
             TaskSettings.Site.URL = SiteUrlTextBox.Text.Trim().TrimEnd("/"c)
+            MyBase.Save()
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' The OneDrive destination of a OneDrive task: the tenant's admin center, whose users' OneDrive sites the task
+    ''' imports into (App/Scheduling/CredentialsWizardView is this page in another version, on another wizard frame).
+    ''' </summary>
+    Friend Class OneDriveURLSelectionPage
+        Inherits NavigatorPage
+
+        Private ReadOnly AdminCenterUrlTextBox As TextBox
+
+        Public Sub New(ByVal viewName As String, ByVal settings As TaskSettings)
+            MyBase.New(viewName, settings)
+            AdminCenterUrlTextBox = AddTextBox(NameOf(AdminCenterUrlTextBox), 0)
+        End Sub
+
+        Public Overrides Sub Load()
+            MyBase.Load()
+            AdminCenterUrlTextBox.Text = TaskSettings.Site.AdminCenterURL
+            IsDirty = False
+        End Sub
+
+        ''' <summary>An absolute https address.</summary>
+        Public Overrides Function Validate() As Boolean
+            Dim address As Uri = Nothing
+            If Not Uri.TryCreate(AdminCenterUrlTextBox.Text.Trim(), UriKind.Absolute, address) OrElse address.Scheme <> Uri.UriSchemeHttps Then
+                ShowErrorMessage(AdminCenterUrlTextBox, Dialogs.WizardConstants.InvalidSiteUrl)
+                Return False
+            End If
+            Return True
+        End Function
+
+        Public Overrides Sub Save()
+            If IsDirty Then Navigator.IsDirty = True
+            TaskSettings.Site.AdminCenterURL = AdminCenterUrlTextBox.Text.Trim().TrimEnd("/"c)
             MyBase.Save()
         End Sub
     End Class

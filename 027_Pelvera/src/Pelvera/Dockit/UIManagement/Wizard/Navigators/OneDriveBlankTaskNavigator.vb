@@ -14,7 +14,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
     ''' </summary>
     Friend Class OneDriveBlankTaskNavigator
         Inherits NavigatorBase
-        Implements IFilesystemImporttoLibrary, ISPSite, ITaskcontext
+        Implements IFilesystemImporttoLibrary, ITaskcontext
         Dim _taskSettings As TaskSettings
 
         Property Web As ClientContext
@@ -28,7 +28,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
             Me._taskSettings = settings
         End Sub
 
-        Public Property Tasksettings As TaskSettings Implements IFilesystemImporttoLibrary.Tasksettings, ITaskcontext.Tasksettings
+        Public Property Tasksettings As TaskSettings Implements ITaskcontext.Tasksettings
             Get
                 Return _taskSettings
             End Get
@@ -37,7 +37,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
             End Set
         End Property
 
-        Public Property FieldsList As Dictionary(Of String, AllListColumn) Implements ISPSite.FieldsList
+        Public Property FieldsList As Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection) Implements ITaskcontext.FieldsList
 
         ''' <summary>
         ''' Incremental migration removes the file options step and disposes its view. Otherwise the
@@ -62,7 +62,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
             ViewNames.AddLast(dialogs.Steponedrivewebtargetselection)
             ViewNames.AddLast(dialogs.StepSelectItems)
             ViewNames.AddLast(dialogs.StepLoadingMapping)
-            ViewNames.AddLast(dialogs.StepColumnMapping)
+            ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] ViewNames.AddLast(dialogs.StepColumnMapping)
             ViewNames.AddLast(dialogs.StepOneDrive)
             ViewNames.AddLast(dialogs.StepCustomizeListDescriptor)
             ViewNames.AddLast(dialogs.StepSettings)
@@ -101,9 +101,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                     view = New MappingLoadPage(viewName, _taskSettings)
 
                 Case dialogs.StepColumnMapping
-                    view = New ColumnMappingPage(viewName, _taskSettings)
-                    view.Title = dialogs.StepColumnMapping
-                    view.Description = dialogs.descripcolumnmapp
+                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] view = New ColumnMappingPage(viewName, _taskSettings)
+                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] view.Title = dialogs.StepColumnMapping
+                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] view.Description = dialogs.descripcolumnmapp
 
                 Case dialogs.StepOneDrive
                     view = New MappingPage(viewName, _taskSettings, False)
