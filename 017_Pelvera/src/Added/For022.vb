@@ -66,3 +66,31 @@ Namespace Pelvera.Windows.Application.Usage
     End Class
 
 End Namespace
+
+' The navigator base members under the names that 022's other-version navigators (DocKitTaskNavigation) read:
+' ListItems is the step order (ViewNames), FormViewsHash the created views (ViewContainer), ISOx2 the current view.
+Namespace Pelvera.Windows.Application.UI
+
+    Partial Public Class NavigatorBase
+
+        Protected ReadOnly Property ListItems() As LinkedList(Of String)
+            Get
+                Return ViewNames
+            End Get
+        End Property
+
+        Protected ReadOnly Property FormViewsHash() As Dictionary(Of String, IView)
+            Get
+                Return ViewContainer
+            End Get
+        End Property
+
+        Protected ReadOnly Property ISOx2() As FormView
+            Get
+                Return CurrentView
+            End Get
+        End Property
+
+    End Class
+
+End Namespace

@@ -10,6 +10,7 @@ Imports System.Web
 Imports Pelvera.DocKIT
 Imports System.Net
 Imports BdcRecordLookup
+Imports RemoteWeb = Pelvera.SharePoint.Remoting.SPWeb
 
 Namespace DocKitTaskNavigation
 

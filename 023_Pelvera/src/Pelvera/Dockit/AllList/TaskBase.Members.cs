@@ -22,6 +22,14 @@ namespace Pelvera.DocKIT.AllList
             set { ActionType = value; }
         }
 
+        /// <summary>The action type under the name that 022's update task navigator (DocKitTaskNavigation) reads.</summary>
+        [XmlIgnore]
+        public BaseActionType BaseActionType
+        {
+            get { return ActionType; }
+            set { ActionType = value; }
+        }
+
         /// <summary>The settings file of a task that was saved before; empty for a new task.</summary>
         [XmlIgnore]
         public string ConfigurationFile
