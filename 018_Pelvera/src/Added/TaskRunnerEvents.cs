@@ -64,7 +64,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     }
 
     /// <summary>The progress of a run as 042's ProgressForm shows it: the action, its source and destination, the entry's and
-    /// the run's percentage, the items and the sizes (KB) processed.</summary>
+    /// the run's percentage, the items processed and failed, and the sizes (KB) processed.</summary>
     public class TaskProgressChangedEventArgs : EventArgs
     {
         public string TaskName { get; set; }
@@ -76,6 +76,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public int OverallTaskProgress { get; set; }
         public ulong TotalItemsToProcess { get; set; }
         public ulong TotalItemsProcessed { get; set; }
+        public int TotalItemsFailed { get; set; }
         public double ItemsProcessedSizeInKb { get; set; }
         public double CompletedItemsProcessedSizeInKb { get; set; }
         public double TotalDataSizeInKb { get; set; }
@@ -151,7 +152,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     public partial class TaskRunnerCore
     {
         /// <summary>The run's progress after a status update, from the runner's counters: the entry's percentage and its sizes
-        /// scanned and exported, the entries processed of the run's and the size migrated so far (KB).</summary>
+        /// scanned and exported, the entries processed of the run's, its errors and the size migrated so far (KB).</summary>
         internal TaskProgressChangedEventArgs GetProgress(string actionName)
         {
             return new TaskProgressChangedEventArgs
@@ -165,6 +166,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 OverallTaskProgress = _overallItemsToProcess == 0 ? 0 : (int)Math.Min(100, 100 * (ulong)_overallItemsProcessed / _overallItemsToProcess),
                 TotalItemsToProcess = _overallItemsToProcess,
                 TotalItemsProcessed = (ulong)_overallItemsProcessed,
+                TotalItemsFailed = _overallErrors,
                 ItemsProcessedSizeInKb = _totalSize,
                 CompletedItemsProcessedSizeInKb = _exportedSize,
                 TotalDataSizeInKb = _overallSize

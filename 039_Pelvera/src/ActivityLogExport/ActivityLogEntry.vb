@@ -24,25 +24,25 @@ Partial Friend Class ActivityLogEntry
 
 #Region "IActivityLogController Properties"
 
-   Public ReadOnly Property ActivityLogPath As String Implements IActivityLogController.ActivityLogPath
+   Public ReadOnly Property ActivityLogPath As String Implements IActivityLogController.ActivityLogPath, IActivityLogNode.ActivityLogPath
       Get
          Return _activityLogPath
       End Get
    End Property
 
-   Public ReadOnly Property DestinationDomainUserName As String Implements IActivityLogController.DestinationDomainUserName, ITaskNavigationState.DestinationDomainUserName
+   Public ReadOnly Property DestinationDomainUserName As String Implements IActivityLogController.DestinationDomainUserName, IActivityLogNode.DestinationDomainUserName
       Get
          Return _destinationDomainUserName
       End Get
    End Property
 
-   Public ReadOnly Property ElapsedTime As String Implements IActivityLogController.ElapsedTime
+   Public ReadOnly Property ElapsedTime As String Implements IActivityLogController.ElapsedTime, IActivityLogNode.ElapsedTime
       Get
          Return _elapsedTime
       End Get
    End Property
 
-   Public ReadOnly Property EndTime As String Implements IActivityLogController.EndTime
+   Public ReadOnly Property EndTime As String Implements IActivityLogController.EndTime, IActivityLogNode.EndTime
       Get
          Return _endTime
       End Get
@@ -59,19 +59,19 @@ Partial Friend Class ActivityLogEntry
       End Set
    End Property
 
-   Public ReadOnly Property Remarks As String Implements IActivityLogController.Remarks
+   Public ReadOnly Property Remarks As String Implements IActivityLogController.Remarks, IActivityLogNode.Remarks
       Get
          Return _remarks
       End Get
    End Property
 
-   Public ReadOnly Property SourceDomainUserName As String Implements IActivityLogController.SourceDomainUserName
+   Public ReadOnly Property SourceDomainUserName As String Implements IActivityLogController.SourceDomainUserName, IActivityLogNode.SourceDomainUserName
       Get
          Return _sourceDomainUserName
       End Get
    End Property
 
-   Public ReadOnly Property StartTime As String Implements IActivityLogController.StartTime
+   Public ReadOnly Property StartTime As String Implements IActivityLogController.StartTime, IActivityLogNode.StartTime
       Get
          Return _startTime
       End Get
@@ -135,7 +135,7 @@ Partial Friend Class ActivityLogEntry
    ''' <summary>
    ''' Shows the form modally with this entry as owner. The call blocks until the dialog closes.
    ''' </summary>
-   Public Sub LoadActivityLogViewerDialog(controller As IActivityLogController, viewer As IActivityLogViewer) Implements IActivityLogNode.LoadActivityLogViewerDialog
+   Public Sub LoadActivityLogViewerDialog(controller As IActivityLogController, viewer As IActivityLogViewer)
       Dim lDialog As MetadataViewer.TaskActivityForm = New MetadataViewer.TaskActivityForm(controller, viewer)
       lDialog.ShowDialog(Me)
       lDialog = Nothing

@@ -169,7 +169,7 @@ Public Class ExportProgressForm
         End Set
     End Property
 
-    Private Sub ExportProgress_ActionStarted(ByVal sender As Object, ByVal e As Boolean) Handles eventSource.ProgressModeChanged
+    Private Sub ExportProgress_ActionStarted(ByVal sender As Object, ByVal e As Boolean) Handles eventSource.ActionStarted
 
         If e = True Then
             ' The event can be raised off the UI thread, so the style change goes through Invoke.
@@ -181,7 +181,7 @@ Public Class ExportProgressForm
 
     End Sub
 
-    Private Sub ExportProgress_MessageNotification(ByVal sender As Object, ByVal e As MessageEventArgs) Handles eventSource.ProgressChanged
+    Private Sub ExportProgress_MessageNotification(ByVal sender As Object, ByVal e As MessageEventArgs) Handles eventSource.MessageNotification
         ' A VB Static local keeps its value between calls. The title is rewritten only when the
         ' overall percentage changes, starting from 0.
         Static hasBegun As Integer
@@ -217,13 +217,13 @@ Public Class ExportProgressForm
         End Try
     End Sub
 
-    Private Sub ExportProgress_ImportNotification(ByVal sender As Object, ByVal bStarted As Boolean) Handles eventSource.TaskCompleted
+    Private Sub ExportProgress_ImportNotification(ByVal sender As Object, ByVal bStarted As Boolean) Handles eventSource.ImportNotification
 
         ' The End button's enabled state follows bStarted.
         Me.Invoke(EnableStartBtn, bStarted)
     End Sub
 
-    Private Sub ExportProgress_RunTaskFinished(ByVal sender As Object, ByVal e As TaskStatusEventArgs) Handles eventSource.TaskStarted
+    Private Sub ExportProgress_RunTaskFinished(ByVal sender As Object, ByVal e As TaskStatusEventArgs) Handles eventSource.RunTaskFinished
         ' This uses the same marker rule as MessageNotification, so the display name and title are
         ' left unchanged when the marker is present.
         If _sourceRoot.Contains(Strings2.NoProgressMarker()) = False Then

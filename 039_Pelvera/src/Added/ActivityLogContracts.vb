@@ -124,20 +124,22 @@ Namespace AppHost
         Property ParentNode() As String
     End Interface
 
-    ''' <summary>The log pages of a task (012's IActivityLogViewer, over the viewer's GridControls pages).</summary>
+    ''' <summary>The log pages of a task (012's IActivityLogViewer).</summary>
     Public Interface IActivityLogViewer
-        Property TaskName() As String
-        Property TaskType() As String
-        Property ActivityLogPath() As String
-        Property TaskActivityPages() As List(Of GridControls.ActivityPage)
-        Sub Initialize(ByVal pageViewName As String)
-        Sub Load(ByVal pageViewName As String)
-        Function CancelLoad(ByVal pageViewName As String) As Boolean
+        Inherits App.Core.IActivityLogViewer
     End Interface
 
-    ''' <summary>What opens the activity viewer for a log entry and its pages (012's IActivityDialogLoader).</summary>
+    ''' <summary>What opens the activity viewer for a log entry and its pages (012's IActivityDialogLoader), and the
+    ''' run's values that the entry gives as a node of the task's history.</summary>
     Public Interface IActivityLogNode
         Sub LoadActivityLogViewerDialog(ByVal controller As IActivityLogController, ByVal viewer As IActivityLogViewer)
+        ReadOnly Property ActivityLogPath() As String
+        ReadOnly Property DestinationDomainUserName() As String
+        ReadOnly Property ElapsedTime() As String
+        ReadOnly Property EndTime() As String
+        ReadOnly Property Remarks() As String
+        ReadOnly Property SourceDomainUserName() As String
+        ReadOnly Property StartTime() As String
     End Interface
 
 End Namespace

@@ -1,8 +1,9 @@
 ' The in-process run of a task (ActivityLogExport.ExportProgressForm, opened by the publish wizard's run page
 ' ExportWizard.TaskRunView): what the form calls and no file of the first commit holds, written from its calls and from
 ' 042's ProgressForm, which runs a saved task through the same runner (part 018's Pelvera.XPlica.TaskRunner).
-' - IExportEventSource and its two args classes are 018's runner events (project aliases, App.vbproj "ActivityLogExport");
-'   the args' values under the names this form reads them by are below (ExportProgressValues).
+' - IExportEventSource: the form's four events, raised by ExportEventSource from 018's runner events; the progress args
+'   are 018's (project alias MessageEventArgs, App.vbproj "ActivityLogExport"), their values under the form's names below
+'   (ExportProgressValues).
 ' - TaskManager: the form's run of its task (018's TaskRunner).
 ' - ExportProgressForm.Initialize(task name, task type): TaskRunView calls it before showing the form.
 Imports System.Net
@@ -21,9 +22,9 @@ Namespace ActivityLogExport
         Private Shared runner As TaskRunner
 
         ''' <summary>Creates the runner of a task by its name and type, run as the given accounts; its events.</summary>
-        Friend Shared Function CreateRunner(ByVal taskName As String, ByVal taskType As String, ByVal sourceCredentials As ICredentials, ByVal destinationCredentials As ICredentials) As ITaskRunnerEventSource
+        Friend Shared Function CreateRunner(ByVal taskName As String, ByVal taskType As String, ByVal sourceCredentials As ICredentials, ByVal destinationCredentials As ICredentials) As IExportEventSource
             runner = New TaskRunner(taskName, taskType, sourceCredentials, destinationCredentials, SPAuthenticationMode.Windows, SPAuthenticationMode.Windows)
-            Return runner.TaskRunnerEventSource
+            Return New ExportEventSource(runner.TaskRunnerEventSource)
         End Function
 
         Public Shared Function CreateTaskActivityPersistance(ByVal activityLogPath As String) As Boolean
@@ -42,6 +43,61 @@ Namespace ActivityLogExport
         Public Shared Function CloseTaskActivityPersistance() As Boolean
             Return runner.CloseTaskActivityPersistance()
         End Function
+
+    End Class
+
+    ''' <summary>The events of a run that ExportProgressForm handles.</summary>
+    Public Interface IExportEventSource
+        ''' <summary>True when the progress is unknown (a marquee bar), False for blocks.</summary>
+        Event ActionStarted As EventHandler(Of Boolean)
+        Event MessageNotification As EventHandler(Of MessageEventArgs)
+        ''' <summary>True when the run has started (the End button may stop it).</summary>
+        Event ImportNotification As EventHandler(Of Boolean)
+        Event RunTaskFinished As EventHandler(Of TaskStatusEventArgs)
+    End Interface
+
+    ''' <summary>The end of a run: the account it read its source as, the last source it processed and its status.</summary>
+    Public Class TaskStatusEventArgs
+        Inherits EventArgs
+
+        Public Sub New(ByVal sourceDisplayName As String, ByVal sourceItemTitle As String, ByVal statusMessage As String)
+            Me.SourceDisplayName = sourceDisplayName
+            Me.SourceItemTitle = sourceItemTitle
+            Me.StatusMessage = statusMessage
+        End Sub
+
+        Public ReadOnly Property SourceDisplayName As String
+        Public ReadOnly Property SourceItemTitle As String
+        Public ReadOnly Property StatusMessage As String
+    End Class
+
+    ''' <summary>
+    ''' 018's runner events as the form's: the marquee switch (ProgressModeChanged), each progress change, the start of the
+    ''' run (TaskStarted, which also gives the source account) and its end (TaskCompleted, cancelled or not).
+    ''' </summary>
+    Friend NotInheritable Class ExportEventSource
+        Implements IExportEventSource
+
+        Public Event ActionStarted As EventHandler(Of Boolean) Implements IExportEventSource.ActionStarted
+        Public Event MessageNotification As EventHandler(Of MessageEventArgs) Implements IExportEventSource.MessageNotification
+        Public Event ImportNotification As EventHandler(Of Boolean) Implements IExportEventSource.ImportNotification
+        Public Event RunTaskFinished As EventHandler(Of TaskStatusEventArgs) Implements IExportEventSource.RunTaskFinished
+
+        Private sourceUserName As String = String.Empty
+        Private lastSource As String = String.Empty
+
+        Friend Sub New(ByVal runnerEvents As ITaskRunnerEventSource)
+            AddHandler runnerEvents.ProgressModeChanged, Sub(sender, isMarquee) RaiseEvent ActionStarted(Me, isMarquee)
+            AddHandler runnerEvents.ProgressChanged, Sub(sender, e)
+                                                         lastSource = e.SourceDescription
+                                                         RaiseEvent MessageNotification(Me, e)
+                                                     End Sub
+            AddHandler runnerEvents.TaskStarted, Sub(sender, e)
+                                                     sourceUserName = e.SourceUserName
+                                                     RaiseEvent ImportNotification(Me, True)
+                                                 End Sub
+            AddHandler runnerEvents.TaskCompleted, Sub(sender, isCancelled) RaiseEvent RunTaskFinished(Me, New TaskStatusEventArgs(sourceUserName, lastSource, If(isCancelled, XplicaConstantStrings.ConstStringInCompletedByCancellation, XplicaConstantStrings.ConstStringCompleted)))
+        End Sub
 
     End Class
 
@@ -72,8 +128,8 @@ Namespace ActivityLogExport
     End Class
 
     ''' <summary>
-    ''' The runner's values under the names the progress form reads them by (018's TaskProgressChangedEventArgs and
-    ''' TaskStartedEventArgs). The migrated/failed pair are the two sizes that 042's ProgressForm shows in the same label.
+    ''' The runner's values under the names the progress form reads them by (018's TaskProgressChangedEventArgs; the rest in
+    ''' ExportEventSource). Migrated is the size that 042's ProgressForm shows in the same label, failed the run's errors.
     ''' </summary>
     Friend Module ExportProgressValues
 
@@ -118,25 +174,13 @@ Namespace ActivityLogExport
         End Function
 
         <Runtime.CompilerServices.Extension>
-        Friend Function ItemsFailed(ByVal e As TaskProgressChangedEventArgs) As Double
-            Return e.ItemsProcessedSizeInKb
+        Friend Function ItemsFailed(ByVal e As TaskProgressChangedEventArgs) As Integer
+            Return e.TotalItemsFailed
         End Function
 
         <Runtime.CompilerServices.Extension>
         Friend Function DataProcessed(ByVal e As TaskProgressChangedEventArgs) As Double
             Return e.TotalDataSizeInKb
-        End Function
-
-        ''' <summary>The account the run reads its source as.</summary>
-        <Runtime.CompilerServices.Extension>
-        Friend Function SourceDisplayName(ByVal e As TaskStartedEventArgs) As String
-            Return e.SourceUserName
-        End Function
-
-        ''' <summary>The account the run writes its destination as.</summary>
-        <Runtime.CompilerServices.Extension>
-        Friend Function SourceItemTitle(ByVal e As TaskStartedEventArgs) As String
-            Return e.DestinationUserName
         End Function
 
     End Module

@@ -80,7 +80,7 @@ Namespace AppHost
         ''' <summary>The folder of the run's activity logs.</summary>
         Public Property ActivityLogPath() As String Implements IActivityLogViewer.ActivityLogPath
 
-        Public Property TaskActivityPages() As List(Of GridControls.ActivityPage) Implements IActivityLogViewer.TaskActivityPages
+        Public Property TaskActivityPages() As List(Of GridControls.ActivityPage)
             Get
                 Return m_pageViews
             End Get
@@ -88,6 +88,19 @@ Namespace AppHost
                 m_pageViews = value
             End Set
         End Property
+
+        ''' <summary>The pages as 012's viewer hands them on (each page is one of 012's page views).</summary>
+        Private Property PageViews() As List(Of App.Grid.IPageView) Implements IActivityLogViewer.TaskActivityPages
+            Get
+                Return If(m_pageViews Is Nothing, Nothing, m_pageViews.Cast(Of App.Grid.IPageView)().ToList())
+            End Get
+            Set(ByVal value As List(Of App.Grid.IPageView))
+                m_pageViews = If(value Is Nothing, Nothing, value.Cast(Of GridControls.ActivityPage)().ToList())
+            End Set
+        End Property
+
+        ''' <summary>The activity viewer that shows the pages.</summary>
+        Public Property ActivityDialog() As Form Implements IActivityLogViewer.ActivityDialog
 
         Public Sub SetUpdator(ByVal reporter As ProgressReporter)
             m_progressReporter = reporter
