@@ -35,10 +35,11 @@ namespace Pelvera.XPlica.Exporting.Model
             Skiptheitem = LeaveAsIs,
             Continueandpostafte = 3,
             Stopthejob = 4,
-            // The names that 039's check-in options page (App/Export/Ui) uses.
+            // The names that 039's check-in options page (App/Export/Ui) uses, by its radios' texts: leave it out,
+            // check it back in, discard the previous version (overwrite it).
             Leave = LeaveAsIs,
-            Remove = Overwrite,
-            Discard = CheckIn
+            Remove = CheckIn,
+            Discard = Overwrite
         }
 
         public enum DocumentStatusOptions
