@@ -76,7 +76,9 @@ namespace Pelvera.DocKIT
 }
 namespace Pelvera.DocKIT.Controls
 {
-    public enum AlternatevlaueType { SharePointDefault, Specified, FromMapping }
+    public enum AlternatevlaueType { SharePointDefault, Specified, FromMapping,
+        // 027's MappingWizardForm names them so.
+        Default = SharePointDefault, Value = Specified, System = FromMapping }
     public enum ApproverCommentOptions
     {
         None,

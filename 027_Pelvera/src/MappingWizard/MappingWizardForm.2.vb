@@ -5,7 +5,7 @@ Partial Class MappingWizardForm
         InitializeComponent()
         ' InitializeComponent creates these controls, so it has to run first; adding a handler
         ' before it would dereference Nothing.
-        AddHandler EditButton.Click, AddressOf EditButton_Click
+        AddHandler EditButton.Click, AddressOf EditMappingClick
         AddHandler ResetAllButton.Click, AddressOf ReloadMappingData
         AddHandler DeleteButton.Click, AddressOf RunPrimaryAction
         AddHandler btnLoadSourceDomain.Click, AddressOf OnLoadDomainsClick

@@ -73,7 +73,7 @@ Partial Public Class MappingWizardForm
                     ' match tagUSER exactly, because the comparison is case-sensitive.
                     For Each directoryEntry As DirectoryEntry In rootDirectoryEntry.Children
                         If (String.Compare(directoryEntry.SchemaClassName, DocKITStringConstants.tagUSER, False) = 0) Then
-                            SourceUsers.Add(directoryEntry.Name)
+                            _sourceUsers.Add(directoryEntry.Name)
                             ' Progress is reported once for each user added, always at 100, so the
                             ' bar stays in marquee style.
                             processStatusUpdater.OnProcessStatusUpdate(DocKITStringConstants.processLoadSourceUsers, 100)

@@ -34,18 +34,18 @@ Partial Public Class MappingWizardForm
                             Else
                                 mapSets = Pelvera.DocKIT.Controls.MappingSettings.GetInstance(strTitle)
                             End If
-                            mappingColumns = mapSets.ColumnMapping.Columns
+                            _mappingColumns = mapSets.ColumnMapping.Columns
                             ' The stored columns are replaced by the list view contents. The
                             ' placeholder row marked NewRowSign is skipped, and every other row
                             ' needs sub-items 1 to 3.
-                            mappingColumns.Clear()
+                            _mappingColumns.Clear()
                             For Each objListItem As ListViewItem In ItemsToMapListView.Groups(0).Items
                                 If objListItem.Text <> ResourceStrings.NewRowSign Then
                                     Dim SourceColumnName As String = objListItem.Text
                                     Dim DestinationColumnName As String = objListItem.SubItems(1).Text
                                     Dim DestinationInternalName As String = objListItem.SubItems(2).Text
                                     Dim condition As String = objListItem.SubItems(3).Text
-                                    mappingColumns.Add(New Pelvera.DocKIT.Controls.MappingColumns(SourceColumnName, DestinationColumnName, DestinationInternalName, condition))
+                                    _mappingColumns.Add(New Pelvera.DocKIT.Controls.MappingColumns(SourceColumnName, DestinationColumnName, DestinationInternalName, condition))
                                 End If
                             Next
                             ApplyFileNameSettings()

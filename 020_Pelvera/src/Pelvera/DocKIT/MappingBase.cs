@@ -7,7 +7,7 @@ using System.Xml;
 namespace Pelvera.DocKIT {
   [Serializable()]
   [System.Xml.Serialization.XmlType("MappingBase")]
-  public class MappingBase {
+  public partial class MappingBase {
     #region Fields
     [XmlIgnore]
     private string _templateName = "";

@@ -276,7 +276,7 @@ namespace Pelvera.DocKIT.Controls
     /// Represent A Column Mapping.
     /// </summary>
     [XmlType("MappingColumns", Namespace = @"http://schemas.product.example/DocKIT2010/MappingColumns/")]
-    public class MappingColumns
+    public partial class MappingColumns
     {
         public MappingColumns()
         {
