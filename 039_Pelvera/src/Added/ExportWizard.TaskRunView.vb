@@ -4,8 +4,7 @@
 '    navigator addresses the page by); ViewHelp, its help topic (usynL.WizardPageBase.HelpString);
 '  - ExportWizard.ViewResources.RunTaskView: the run page's view name (a string table no file holds; placeholder, its
 '    own name).
-' Out of the build with the page until the run and log classes it creates (ActivityLogExport.ExportProgressForm,
-' ActivityLogEntry, ActivityLogReport2) build.
+'  - the run's values as an AppHost.IActivityLogNode (the page implements it; the values it hands the log entry).
 Namespace ExportWizard
 
     Partial Class TaskRunView
@@ -19,6 +18,50 @@ Namespace ExportWizard
             Set(ByVal value As String)
                 ViewName = value
             End Set
+        End Property
+
+        ' The run's values as a node of the task's history (the same values the page hands the log entry).
+        Private ReadOnly Property NodeActivityLogPath() As String Implements AppHost.IActivityLogNode.ActivityLogPath
+            Get
+                Return _persistenceFolder
+            End Get
+        End Property
+
+        Private ReadOnly Property NodeStartTime() As String Implements AppHost.IActivityLogNode.StartTime
+            Get
+                Return _startTime
+            End Get
+        End Property
+
+        Private ReadOnly Property NodeEndTime() As String Implements AppHost.IActivityLogNode.EndTime
+            Get
+                Return _endTime
+            End Get
+        End Property
+
+        Private ReadOnly Property NodeElapsedTime() As String Implements AppHost.IActivityLogNode.ElapsedTime
+            Get
+                Return String.Format(My.Resources.ElapsedTimeFormat, _elapsedTime.Hours, _elapsedTime.Minutes, _elapsedTime.Seconds)
+            End Get
+        End Property
+
+        Private ReadOnly Property NodeRemarks() As String Implements AppHost.IActivityLogNode.Remarks
+            Get
+                Return _resultMessage
+            End Get
+        End Property
+
+        ''' <summary>The page knows no accounts (the log entry it creates leaves them unset too).</summary>
+        Private ReadOnly Property NodeSourceDomainUserName() As String Implements AppHost.IActivityLogNode.SourceDomainUserName
+            Get
+                Return Nothing
+            End Get
+        End Property
+
+        Private ReadOnly Property NodeDestinationDomainUserName() As String Implements AppHost.IActivityLogNode.DestinationDomainUserName
+            Get
+                Return Nothing
+            End Get
         End Property
 
         Public Property ViewHelp() As String

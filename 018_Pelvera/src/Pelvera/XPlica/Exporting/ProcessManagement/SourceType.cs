@@ -8,6 +8,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         // The names that 039's activity viewers use for a column that comes from the SharePoint source.
         Field = SharePoint,
         List = SharePoint,
-        SharePointSource = SharePoint
+        SharePointSource = SharePoint,
+        // The value of a column that comes from the metadata file (039 ActivityLogReport2.4.vb:240).
+        Property = LookupFile
     }
 }
