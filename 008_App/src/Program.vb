@@ -1,6 +1,6 @@
 ' Start of the two main windows of this part (their starts are missing): the launcher
 ' (App.Forms.MainForm) and, with the argument "tasks", the list-exporter task manager
-' (App.TaskTree.MainForm). Product information and the error log are set up first; each window's
+' (App.TaskTree.MainForm), and with "run <task>" the task runner of the windows' Run command. Product information and the error log are set up first; each window's
 ' OnShown then runs its licence check.
 Public Module Program
 
@@ -11,6 +11,11 @@ Public Module Program
         writer.ProductLongName = Pelvera.Windows.Application.Usage.Product.FullName
         writer.ProductVersion = Pelvera.Windows.Application.Usage.Product.Version
         writer.ErrorLogPath = AppPaths.GetAllUsersApplicationDataFolderPath()
+        ' "run <task>": the task runner the windows' Run command starts (TaskRunCommand); the exit code is the result.
+        If args.Length > 1 AndAlso String.Equals(args(0), TaskRunCommand.Verb, StringComparison.OrdinalIgnoreCase) Then
+            Environment.ExitCode = CInt(TaskRunCommand.Run(args(1)))
+            Return
+        End If
         System.Windows.Forms.Application.EnableVisualStyles()
         If args.Length > 0 AndAlso String.Equals(args(0), "tasks", StringComparison.OrdinalIgnoreCase) Then
             ' The task manager registers itself under its name on the running application.

@@ -73,6 +73,21 @@ Namespace Forms
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Run Task (Tasks › Run Task, the tool bar's Run): the selected task runs in its task runner (TaskRunCommand),
+        ''' tracked under the task's name until it exits (HandleProcessExited).
+        ''' </summary>
+        Private Sub RunSelectedTask(ByVal sender As Object, ByVal e As EventArgs) Handles RunMenuItem.Click, pasteButton.Click
+            LoadSelectedTask()
+            Dim name As String = TaskName
+            If String.IsNullOrEmpty(name) OrElse IsScheduledTask(name) Then Return
+            Try
+                TrackProcess(name, TaskRunCommand.Start(name, AddressOf HandleProcessExited))
+            Catch ex As Exception
+                ErrorLogHost.GetInstance().WriteToLog(StringTable.LogSource, name, ex.Message)
+            End Try
+        End Sub
+
         Private Sub OnTaskProcessExited(ByVal taskName As String, ByVal taskProcess As Process)
             If InvokeRequired Then
                 Invoke(New ProcessExitedHandler(AddressOf OnTaskProcessExited), taskName, taskProcess)

@@ -87,6 +87,22 @@ Namespace TaskTree
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Run (Task › Run, the tool bar's Run): the selected task runs in its task runner (TaskRunCommand), tracked
+        ''' under the task's name; Delete and Run stay disabled until the runner exits (OnProcessExited).
+        ''' </summary>
+        Private Sub RunSelectedTask(ByVal sender As Object, ByVal e As EventArgs) Handles RunNowMenuItem.Click, RunNowButton.Click
+            LoadSelectedTask()
+            Dim taskName As String = mCurrentTaskName
+            If String.IsNullOrEmpty(taskName) OrElse IsTaskRunning(taskName) Then Return
+            Try
+                TrackProcessStart(taskName, TaskRunCommand.Start(taskName, AddressOf OnProcessExited))
+                UpdateTaskCommandState(taskName, True)
+            Catch ex As Exception
+                Logger.GetInstance().WriteToLog(ResourceStrings.MainFormLogSource(), taskName, ex.Message)
+            End Try
+        End Sub
+
         Private Sub HandleProcessExit(ByVal taskName As String, ByVal taskProcess As Process)
             TrackProcessStop(taskName, taskProcess)
             UpdateTaskCommandState(taskName)

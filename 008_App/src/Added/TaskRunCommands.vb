@@ -1,0 +1,60 @@
+' The two windows' Run command (task manager RunNowMenuItem/RunNowButton, launcher RunMenuItem/pasteButton): the saved
+' task runs in a task runner process of its own, which the window tracks under the task's name until it exits (the
+' windows' process tracking: TrackProcessStart/IsTaskRunning, TrackProcess/IsScheduledTask). The list exporter's task
+' runner program is not in the first commit: its work is this program's verb "run <task>" (Program.vb), which hands
+' the saved task to the list exporter's engine, 013's ListExport.ListExporter.RunTask, as 042's runner does for the
+' migrator (CreateTaskActivityPersistance on the run's folder, RunTask, CloseTaskActivityPersistance).
+Imports System.IO
+Imports Pelvera.SPListX.Exporting.Model
+
+Friend NotInheritable Class TaskRunCommand
+
+    Friend Const Verb As String = "run"
+
+    Private Sub New()
+    End Sub
+
+    ''' <summary>Starts the task runner on the saved task; exited is called when the run ends.</summary>
+    Friend Shared Function Start(ByVal taskName As String, ByVal exited As EventHandler) As Process
+        Dim runner As New Process()
+        ' The program's own file (CodeBase: not a shadow copy of it, which has no assemblies beside it).
+        runner.StartInfo = New ProcessStartInfo(New Uri(GetType(TaskRunCommand).Assembly.CodeBase).LocalPath, Verb & " """ & taskName & """")
+        runner.StartInfo.UseShellExecute = False
+        runner.EnableRaisingEvents = True
+        AddHandler runner.Exited, exited
+        runner.Start()
+        Return runner
+    End Function
+
+    ''' <summary>
+    ''' The runner's work: the saved task through the engine, with the source site's stored credentials and the run's
+    ''' activity folder under the task's folder (named for the run's start). The result is the process's exit code.
+    ''' </summary>
+    Friend Shared Function Run(ByVal taskName As String) As Pelvera.SPListX.RunTaskResult
+        Dim settings As TaskSettings = TaskSettings.Load(taskName, TaskTree.ResourceStrings.AllTasks)
+        If settings Is Nothing Then Return Pelvera.SPListX.RunTaskResult.Failed
+        Dim site As SiteDetails = settings.SourceSite
+        Dim credentials As System.Net.ICredentials = System.Net.CredentialCache.DefaultCredentials
+        If Not String.IsNullOrEmpty(site.DomainUserName) Then credentials = ExportHostModel.CredentialProvider.GetCredentials(site.DomainUserName)
+        Dim engine As Global.App.Core.ITaskRunner = New ListExport.ListExporter(site.URL, site.URL, String.Empty, credentials, site.AuthenticationMode, False, False, String.Empty)
+        ' The runner has no window: the engine's status and activity messages go to the product's log.
+        AddHandler engine.TaskRunnerEventSource.MessageReceived, Sub(sender, e) Log(e.Category, e.Name, e.Value)
+        AddHandler engine.TaskRunnerEventSource.PairReceived, Sub(sender, e) Log(taskName, e.Key, e.Text)
+        AddHandler engine.TaskRunnerEventSource.FlagChanged, Sub(sender, canCancel) Return
+        AddHandler engine.TaskRunnerEventSource.LoadedChanged, Sub(sender, marquee) Return
+        Dim runFolder As String = Path.Combine(settings.GetTaskLocation(), DateTime.Now.ToString("yyyyMMdd-HHmmss"))
+        If Not engine.CreateTaskActivityPersistance(runFolder) Then Return Pelvera.SPListX.RunTaskResult.Failed
+        Try
+            Dim isScheduledRun As Boolean = False
+            Return engine.RunTask(taskName, isScheduledRun)
+        Finally
+            engine.CloseTaskActivityPersistance()
+        End Try
+    End Function
+
+    Private Shared Sub Log(ByVal category As String, ByVal name As String, ByVal value As String)
+        Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter
+        If writer IsNot Nothing Then writer.WriteToLog(category, name, value)
+    End Sub
+
+End Class
