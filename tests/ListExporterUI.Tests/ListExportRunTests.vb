@@ -1,7 +1,8 @@
 Imports System.IO
 
 ' Job 3 from the list-exporter task manager (008 App.TaskTree.MainForm): Run starts the task runner on the selected
-' saved task (the program's "run" verb: 013's engine ListExporter.RunTask), tracked under the task's name while it runs.
+' saved task (the program's "run" verb: 013's engine ListExporter.RunTask), tracked under the task's name while it runs;
+' the run is recorded in the task's history.
 Public Class ListExportRunTests
 
     Public Sub New()
@@ -18,6 +19,7 @@ Public Class ListExportRunTests
         saved.SetTaskName(taskName)
         Assert.True(saved.Save())
         Dim taskFolder As String = Path.GetDirectoryName(saved.GetSettingsPath())
+        Dim runFolder As String = Nothing
         Try
             Using window As New App.TaskTree.MainForm()
                 Dim handle As IntPtr = window.Handle
@@ -42,12 +44,19 @@ Public Class ListExportRunTests
                 End While
                 Assert.True(window.RunNowButton.Enabled)
             End Using
-            ' The engine's run copied the task's settings into the run's activity folder under the task's folder.
-            Dim runFolder As String = Assert.Single(Directory.GetDirectories(taskFolder))
-            Dim copied As String = Assert.Single(Directory.GetFiles(runFolder))
-            Assert.Equal(File.ReadAllText(saved.GetSettingsPath()), File.ReadAllText(copied))
+            ' The run is in the task's history (012's TaskHistoryBase over the runs' folders), with the engine's result
+            ' (Failed here: it counts the task's items through OLE DB) and its folder, into which the engine's run copied
+            ' the task's settings.
+            Using history As New Pelvera.SPListX.TaskHistoryBase(taskName, saved.GetExportMode())
+                Dim run As Object() = Assert.Single(history.TaskHistoryTable.Rows.Cast(Of Data.DataRow)()).ItemArray
+                Assert.Equal(taskName, run(0))
+                Assert.Equal(Pelvera.SPListX.RunTaskResult.Failed.ToString(), run(4))
+                runFolder = CStr(run(8))
+            End Using
+            Assert.Single(Directory.GetFiles(runFolder).Where(Function(f) File.ReadAllText(f) = File.ReadAllText(saved.GetSettingsPath())))
         Finally
             Directory.Delete(taskFolder, True)
+            If runFolder IsNot Nothing Then Directory.Delete(Path.GetDirectoryName(runFolder), True)
         End Try
     End Sub
 

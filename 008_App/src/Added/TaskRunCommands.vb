@@ -3,7 +3,8 @@
 ' windows' process tracking: TrackProcessStart/IsTaskRunning, TrackProcess/IsScheduledTask). The list exporter's task
 ' runner program is not in the first commit: its work is this program's verb "run <task>" (Program.vb), which hands
 ' the saved task to the list exporter's engine, 013's ListExport.ListExporter.RunTask, as 042's runner does for the
-' migrator (CreateTaskActivityPersistance on the run's folder, RunTask, CloseTaskActivityPersistance).
+' migrator (CreateTaskActivityPersistance on the run's folder, RunTask, CloseTaskActivityPersistance, the run's row in
+' the task's history).
 Imports System.IO
 Imports Pelvera.SPListX.Exporting.Model
 
@@ -27,8 +28,10 @@ Friend NotInheritable Class TaskRunCommand
     End Function
 
     ''' <summary>
-    ''' The runner's work: the saved task through the engine, with the source site's stored credentials and the run's
-    ''' activity folder under the task's folder (named for the run's start). The result is the process's exit code.
+    ''' The runner's work: the saved task through the engine, with the source site's stored credentials, in the run's
+    ''' folder under the task's history folder (012's history root, one folder a run, named for its start); the run is
+    ''' recorded there in the task's history (012's Pelvera.SPListX.TaskHistoryBase, which merges the runs' files). The
+    ''' result is the process's exit code.
     ''' </summary>
     Friend Shared Function Run(ByVal taskName As String) As Pelvera.SPListX.RunTaskResult
         Dim settings As TaskSettings = TaskSettings.Load(taskName, TaskTree.ResourceStrings.AllTasks)
@@ -42,15 +45,33 @@ Friend NotInheritable Class TaskRunCommand
         AddHandler engine.TaskRunnerEventSource.PairReceived, Sub(sender, e) Log(taskName, e.Key, e.Text)
         AddHandler engine.TaskRunnerEventSource.FlagChanged, Sub(sender, canCancel) Return
         AddHandler engine.TaskRunnerEventSource.LoadedChanged, Sub(sender, marquee) Return
-        Dim runFolder As String = Path.Combine(settings.GetTaskLocation(), DateTime.Now.ToString("yyyyMMdd-HHmmss"))
-        If Not engine.CreateTaskActivityPersistance(runFolder) Then Return Pelvera.SPListX.RunTaskResult.Failed
+        Dim startTime As DateTime = DateTime.Now
+        Dim runFolder As String = Path.Combine(Global.App.Core.AppDirectories.lt, taskName, startTime.ToString("yyyyMMdd-HHmmss"))
+        Dim result As Pelvera.SPListX.RunTaskResult = Pelvera.SPListX.RunTaskResult.Failed
         Try
-            Dim isScheduledRun As Boolean = False
-            Return engine.RunTask(taskName, isScheduledRun)
+            Directory.CreateDirectory(runFolder)
+            If engine.CreateTaskActivityPersistance(runFolder) Then
+                Dim isScheduledRun As Boolean = False
+                result = engine.RunTask(taskName, isScheduledRun)
+            End If
         Finally
             engine.CloseTaskActivityPersistance()
+            RecordHistory(settings, startTime, result, runFolder)
         End Try
+        Return result
     End Function
+
+    ''' <summary>The run's row in the task's history: task, type, start, end, result, user, not yet read, a manual run, its folder.</summary>
+    Private Shared Sub RecordHistory(ByVal settings As TaskSettings, ByVal startTime As DateTime, ByVal result As Pelvera.SPListX.RunTaskResult, ByVal runFolder As String)
+        Try
+            Using history As New Pelvera.SPListX.TaskHistoryBase(settings.TaskName, settings.GetExportMode(), Path.Combine(runFolder, Global.App.Core.StringTable.ο()))
+                history.TaskHistoryTable.Rows.Add(settings.TaskName, settings.GetExportMode(), startTime, DateTime.Now, result.ToString(), settings.SourceSite.DomainUserName, False, True, runFolder)
+                history.SaveHistory()
+            End Using
+        Catch ex As Exception
+            Log(settings.TaskName, NameOf(RecordHistory), ex.Message)
+        End Try
+    End Sub
 
     Private Shared Sub Log(ByVal category As String, ByVal name As String, ByVal value As String)
         Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter
