@@ -152,7 +152,7 @@ Public Class ImportTaskWizardTests
 
         Dim result As DialogResult = DriveWizard(configurator,
             Sub(page)
-                If page.GetType().Name = "FillInFieldPage" Then CType(Find(page, "rbDynValues"), RadioButton).Checked = True
+                If page.GetType().Name = "FillInFieldPage" Then CType(Find(page, "RadioCSVFile"), RadioButton).Checked = True
             End Sub, New List(Of String))
 
         Assert.Equal(DialogResult.OK, result)
