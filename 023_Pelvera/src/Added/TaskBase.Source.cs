@@ -5,16 +5,23 @@ namespace Pelvera.DocKIT.AllList
     /// <summary>
     /// The names under which 022's other-version metadata pages read the task (declared in no file). Both pages ask, as
     /// their twin Wizards/UpdateViews/MappingOptions.LoadBatchPanel does, whether an unnamed task of the batch task type
-    /// is being made (then the lookup's metadata file, else the batch file, is shown): the source path there is the task
-    /// name and the source type the task type. TaskTypeOption is the action type (MetadataImportView, where the twin reads
+    /// is being made (then the lookup's metadata file, else the batch file, is shown): MetadataImportView reads the task
+    /// name, MetadataLookupView the task's source folder, and both the task type as source type. TaskTypeOption is the action type (MetadataImportView, where the twin reads
     /// ActionType).
     /// </summary>
     public abstract partial class TaskBase
     {
-        /// <summary>AllListUpdatingWizard/MetadataLookupView: the task name.</summary>
+        /// <summary>
+        /// The folder on disk whose files a folder task (CopyAndMove, CopyAndUpdate, Synchronize) copies into the
+        /// library; empty for a task whose rows come from its batch file (AllListUpdatingWizard/MetadataLookupView).
+        /// </summary>
+        [XmlAttribute]
+        public string SourcePath = string.Empty;
+
+        /// <summary>AllListUpdatingWizard/MetadataLookupView: the task's source folder.</summary>
         public string GetSourcePath()
         {
-            return TaskName;
+            return SourcePath;
         }
 
         /// <summary>AllListUpdatingWizard/MetadataLookupView: the task type.</summary>

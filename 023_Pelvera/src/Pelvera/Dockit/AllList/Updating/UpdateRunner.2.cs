@@ -235,6 +235,12 @@ namespace Pelvera.DocKIT.AllList.Updating
                 _destinationList.SetButtonSettings(_taskSettings.Metadata.AllowFillInSettings);
                 _taskSettings.Lookup.ReadData(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out _rowCount);
                 updateResult = UpdateResult.Complete;
+                // A folder task copies the files of its source folder instead of the rows (UpdateRunner.FolderActions).
+                if (IsFolderAction)
+                {
+                    UpdateFolderFiles();
+                    return;
+                }
 
                 for (int i = 0; i < _rowCount; i++)
                 {

@@ -26,11 +26,12 @@ namespace Pelvera.DocKIT.AllList.Updating
 
         /// <summary>
         /// A document import whose rows come from the lookup file (TaskRunnerCore.4 UpdateProcess:
-        /// _taskType == ImportDocuments &amp;&amp; IsBatchFileUsedAsLookupFile).
+        /// _taskType == ImportDocuments &amp;&amp; IsBatchFileUsedAsLookupFile), or a folder task, whose rows are
+        /// the files of its source folder (UpdateRunner.FolderActions).
         /// </summary>
         private bool IsDocumentImport
         {
-            get { return _taskType == ImportDocuments && _taskSettings.IsBatchFileUsedAsLookupFile; }
+            get { return (_taskType == ImportDocuments && _taskSettings.IsBatchFileUsedAsLookupFile) || IsFolderAction; }
         }
 
         /// <summary>
