@@ -18,6 +18,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 		// The names 027's other-version activity viewer (MappingWizard.ActivityLogExporter) reads a move's result by.
 		Succeed = Complete,
 		SucceedWithWarning = Incomplete,
-		Failed = Terminated
+		Failed = Terminated,
+		// and the results viewer (Pelvera/Dockit/UIManagement/TaskActivityViewer) a site connection's result.
+		PartiallySucceed = Incomplete
 	}
 }
