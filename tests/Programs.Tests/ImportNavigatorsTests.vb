@@ -66,6 +66,8 @@ Public Class ImportNavigatorsTests
                         Return
                     End If
                     If Not host.Visible OrElse host.ContainerPanel.Controls.Count = 0 Then Return
+                    ' A page's progress dialog (ProcessStatusUpdater, modal) is up: wait until the page is back.
+                    If Application.OpenForms.Cast(Of Form)().Any(Function(open) open IsNot host AndAlso open.Visible AndAlso open.Modal) Then Return
                     Dim page As Control = host.ContainerPanel.Controls(0)
                     If pages.Count > 0 AndAlso pages(pages.Count - 1) = page.GetType().Name Then Return
                     pages.Add(page.GetType().Name)
@@ -114,7 +116,7 @@ Public Class ImportNavigatorsTests
             End Sub, pages)
 
         Assert.Equal(DialogResult.OK, result)
-        Assert.Equal(New String() {"URLSelectionPage", "ItemsSelectionPage", "MappingLoadPage", "FilterConditionsPage", "MappingPage",
+        Assert.Equal(New String() {"URLSelectionPage", "ItemsSelectionPage", "MappingLoadPage", "ColumnMappingPage", "FilterConditionsPage", "MappingPage",
                                    "FileOptionsPage", "PostMigrationSettingsPage", "TaskSettingsPage"}, pages)
         Dim saved As New TaskSettings("Records import", TaskTypes.MigrationTask)
         Assert.Equal("http://intranet/sites/records", saved.Site.URL)
@@ -163,7 +165,7 @@ Public Class ImportNavigatorsTests
             End Sub, pages)
 
         Assert.Equal(DialogResult.OK, result)
-        Assert.Equal(New String() {"OneDriveURLSelectionPage", "ItemsSelectionPage", "MappingLoadPage", "MappingPage", "FileOptionsPage",
+        Assert.Equal(New String() {"OneDriveURLSelectionPage", "ItemsSelectionPage", "MappingLoadPage", "ColumnMappingPage", "MappingPage", "FileOptionsPage",
                                    "TaskSettingsPage"}, pages)
         Assert.Equal("https://contoso-admin.example.com", New TaskSettings("OneDrive handover", TaskTypes.SharepointOnlineImport).Site.AdminCenterURL)
     End Sub
@@ -187,7 +189,7 @@ Public Class ImportNavigatorsTests
             End Sub, pages)
 
         Assert.Equal(DialogResult.OK, result)
-        Assert.Equal(New String() {"BatchFilePage", "MappingLoadPage", "FilterConditionsPage", "MappingPage", "FileOptionsPage",
+        Assert.Equal(New String() {"BatchFilePage", "MappingLoadPage", "ColumnMappingPage", "FilterConditionsPage", "MappingPage", "FileOptionsPage",
                                    "PostMigrationSettingsPage", "TaskSettingsPage"}, pages)
         Dim saved As New TaskSettings("Quarterly batch", TaskTypes.MetadataTask)
         Assert.Equal(batchFile, saved.BatchFile.BatchFileName)

@@ -56,7 +56,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
             ViewNames.AddLast(UrlSelectionStep)
             ViewNames.AddLast(ItemsSelectionStep)
             ViewNames.AddLast(MappingLoadStep)
-            ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] ViewNames.AddLast(ColumnMappingStep)
+            ViewNames.AddLast(ColumnMappingStep)
             ViewNames.AddLast(FilterConditionsStep)
             ViewNames.AddLast(MappingStep)
             ViewNames.AddLast(FileOptionsStep)
@@ -99,9 +99,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                 Case MappingLoadStep
                     form = New MappingLoadPage(viewName, _taskSettings)
                 Case ColumnMappingStep
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form = New ColumnMappingPage(viewName, _taskSettings)
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Title = ColumnMappingStep
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Description = ColumnMappingDescription
+                    form = New ColumnMappingPage(viewName, _taskSettings)
+                    form.Title = ColumnMappingStep
+                    form.Description = ColumnMappingDescription
                 Case FilterConditionsStep
                     form = New FilterConditionsPage(viewName, _taskSettings)
                 Case MappingStep

@@ -59,7 +59,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
         Protected Overrides Sub Initialize()
             ViewNames.AddLast(MetadataFileStep)
             ViewNames.AddLast(MappingLoadStep)
-            ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] ViewNames.AddLast(ColumnMappingStep)
+            ViewNames.AddLast(ColumnMappingStep)
             ViewNames.AddLast(FilterConditionsStep)
             ViewNames.AddLast(MappingStep)
             ViewNames.AddLast(FileOptionsStep)
@@ -102,9 +102,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                 Case MappingLoadStep
                     form = New MappingLoadPage(viewName, _taskSettings)
                 Case ColumnMappingStep
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form = New ColumnMappingPage(viewName, _taskSettings)
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Title = ColumnMappingStep
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Description = ColumnMappingDescription
+                    form = New ColumnMappingPage(viewName, _taskSettings)
+                    form.Title = ColumnMappingStep
+                    form.Description = ColumnMappingDescription
                 Case FilterConditionsStep
                     form = New FilterConditionsPage(viewName, _taskSettings)
                 Case MappingStep
@@ -239,7 +239,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
         ''' </summary>
         Protected Overrides Sub Initialize()
             ViewNames.AddLast(MappingLoadStep)
-            ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] ViewNames.AddLast(ColumnMappingStep)
+            ViewNames.AddLast(ColumnMappingStep)
             ViewNames.AddLast(FilterConditionsStep)
             ViewNames.AddLast(MappingStep)
             ViewNames.AddLast(FileVersionStatusStep)
@@ -256,9 +256,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                 Case MappingLoadStep
                     form = New MappingLoadPage(viewName, _tasksettings)
                 Case ColumnMappingStep
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form = New ColumnMappingPage(viewName, _tasksettings)
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Title = ColumnMappingStep
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] form.Description = ColumnMappingDescription
+                    form = New ColumnMappingPage(viewName, _tasksettings)
+                    form.Title = ColumnMappingStep
+                    form.Description = ColumnMappingDescription
                 Case FilterConditionsStep
                     form = New FilterConditionsPage(viewName, _tasksettings)
                 Case MappingStep

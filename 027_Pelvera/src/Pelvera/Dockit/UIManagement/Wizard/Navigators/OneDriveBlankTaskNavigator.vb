@@ -62,7 +62,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
             ViewNames.AddLast(dialogs.Steponedrivewebtargetselection)
             ViewNames.AddLast(dialogs.StepSelectItems)
             ViewNames.AddLast(dialogs.StepLoadingMapping)
-            ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] ViewNames.AddLast(dialogs.StepColumnMapping)
+            ViewNames.AddLast(dialogs.StepColumnMapping)
             ViewNames.AddLast(dialogs.StepOneDrive)
             ViewNames.AddLast(dialogs.StepCustomizeListDescriptor)
             ViewNames.AddLast(dialogs.StepSettings)
@@ -101,9 +101,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                     view = New MappingLoadPage(viewName, _taskSettings)
 
                 Case dialogs.StepColumnMapping
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] view = New ColumnMappingPage(viewName, _taskSettings)
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] view.Title = dialogs.StepColumnMapping
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] view.Description = dialogs.descripcolumnmapp
+                    view = New ColumnMappingPage(viewName, _taskSettings)
+                    view.Title = dialogs.StepColumnMapping
+                    view.Description = dialogs.descripcolumnmapp
 
                 Case dialogs.StepOneDrive
                     view = New MappingPage(viewName, _taskSettings, False)

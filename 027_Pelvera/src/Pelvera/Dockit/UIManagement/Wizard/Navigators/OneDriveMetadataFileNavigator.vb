@@ -55,7 +55,7 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
             'The Order Added thorugh the ViewNames becomes the order that would be followed while executing the wizard.
             ViewNames.AddLast(dialogs.StepSharePointOnlineMetaDdataWebFileOrFolderSelection)
             ViewNames.AddLast(dialogs.StepLoadingMapping)
-            ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] ViewNames.AddLast(dialogs.StepColumnMapping)
+            ViewNames.AddLast(dialogs.StepColumnMapping)
             ViewNames.AddLast(dialogs.StepOneDrive)
 
             ' Registered right after StepOneDrive, which is the anchor AddStep uses when it puts
@@ -97,9 +97,9 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Navigators
                     view = New MappingLoadPage(viewName, _taskSettings)
 
                 Case dialogs.StepColumnMapping
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] view = New ColumnMappingPage(viewName, _taskSettings)
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] view.Title = dialogs.StepColumnMapping
-                    ' [waits on Wizard/Pages/ColumnMappingPage, not built yet] view.Description = dialogs.descripcolumnmapp
+                    view = New ColumnMappingPage(viewName, _taskSettings)
+                    view.Title = dialogs.StepColumnMapping
+                    view.Description = dialogs.descripcolumnmapp
 
                 Case dialogs.StepRules
                     view = New RulesPage(viewName, _taskSettings)
