@@ -171,6 +171,10 @@ Public Class ImportTaskWizardTests
         task.MetadataFileName = _metadataFile.ToLower()
         task.PermissionsMappingOptions.PermissionsTemplateName = "Default"
         task.Save()
+        ' The mapping page (ColumnMappingPage, before the permissions page) keeps a permission template it lists.
+        Dim permissionFolder As String = AppEnvironmentHost.CredentialLookup.TemplatesFolder & TaskWizard.UiText.UserPermissionFolder
+        Directory.CreateDirectory(permissionFolder)
+        File.WriteAllText(Path.Combine(permissionFolder, "Default" & TaskWizard.UiText.txt), "")
         Dim configurator As New TaskWizard.TaskConfigurator With {.TaskName = "Contracts", .TaskType = ServerTaskType, .ApplicationPath = _root}
         Dim pages As New List(Of String)
 

@@ -75,6 +75,19 @@ Public Class TreeRowCollection
         Return row
     End Function
 
+    ''' <summary>Adds a row with a value for each column (the validator dialogs' result rows).</summary>
+    Public Overloads Function Add(ByVal ParamArray values() As Object) As TreeGridRow
+        Return AddRow(New TreeGridRow(), values)
+    End Function
+
+    ''' <summary>Adds the given row (of a subclass the caller keeps) with a value for each column.</summary>
+    Public Function AddRow(ByVal row As TreeGridRow, ByVal ParamArray values() As Object) As TreeGridRow
+        Dim target As DataGridView = Grid
+        If target IsNot Nothing Then row.CreateCells(target, values)
+        Add(row)
+        Return row
+    End Function
+
     Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As TreeGridRow)
         MyBase.InsertItem(index, item)
         item.ParentRow = _owner

@@ -109,7 +109,10 @@ namespace Pelvera.DocKIT.Controls
         Overwrite,
         Preserve,
         // 027's wizard mapping page (App/Filters/ColumnMappingPage) names the comment from a file property so.
-        AlternateProperty = FromCustomProperty
+        AlternateProperty = FromCustomProperty,
+        // 027's mapping validator (SharePointConnection/MappingValidationDialog) offers the comment so (its mapping page
+        // shows the validator for AlternateProperty).
+        MappedColumn = AlternateProperty
     }
     
     public enum ContentApprovalStatusOptions
@@ -142,7 +145,10 @@ namespace Pelvera.DocKIT.Controls
         // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
         Overwrite, Preserve,
         // 027's wizard mapping page (App/Filters/ColumnMappingPage) names the content type from a file property so.
-        AlternateProperty = FromCustomProperty }
+        AlternateProperty = FromCustomProperty,
+        // 027's mapping validator (SharePointConnection/MappingValidationDialog) offers the content type so (its mapping
+        // page shows the validator for AlternateProperty).
+        MappedColumn = AlternateProperty }
     public enum NameOptions
     {
         UseDefault,
@@ -165,7 +171,10 @@ namespace Pelvera.DocKIT.Controls
         DigitalbriefcaseCustoms = FromMetadata, UseColumnName = FromMetadata, FileNameWithExtension = FromMetadata,
         FileProperties = FromSummaryProperty, FileNameWithoutExtension = FromSummaryProperty,
         BatchScanCustoms = Usefunction, ExtractNameFromContent = Usefunction,
-        CustomMetadata = FromCustomProperty, UseCustomProperty = FromCustomProperty
+        CustomMetadata = FromCustomProperty, UseCustomProperty = FromCustomProperty,
+        // 027's mapping validator (SharePointConnection/MappingValidationDialog) offers the name so (its mapping page
+        // shows the validator for Metadata).
+        MappedColumn = FromMetadata
     }
 
     /// <summary>

@@ -36,7 +36,7 @@ Public Class DynamicTaskPage
         If taskType = TaskWizard.UiText.eyh() Then
             _taskPage = New TaskPage(True, False)
             AddPage(_taskPage)
-            ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, False))
+            AddPage(New ColumnMappingPage(_taskSettings, False))
             AddPage(_resultPage)
             AddPage(_filterPage)
             AddPage(_settingsPage)
@@ -44,7 +44,7 @@ Public Class DynamicTaskPage
         ElseIf taskType = TaskWizard.UiText.eyj() Then
             _taskPage = New TaskPage(True, False)
             AddPage(_taskPage)
-            ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, False))
+            AddPage(New ColumnMappingPage(_taskSettings, False))
             AddPage(_resultPage)
             AddPage(_filterPage)
             AddPage(_settingsPage)
@@ -54,7 +54,7 @@ Public Class DynamicTaskPage
             ' page; the two branches above build the same sequence.
             _taskPage = New TaskPage(True, True)
             AddPage(_taskPage)
-            ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, False))
+            AddPage(New ColumnMappingPage(_taskSettings, False))
             AddPage(New MigrationOptionsPage(_taskSettings))
             AddPage(_filterPage)
             AddPage(_settingsPage)
@@ -68,8 +68,8 @@ Public Class DynamicTaskPage
         If TypeOf page Is TaskPage Then
             Me._filterPage.Dirty(True)
             Me._settingsPage.Dirty(True)
-        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ColumnMappingPage Then
-            ' [waits on an App/Filters page, not built yet] Me._resultPage.Dirty(True)
+        ElseIf TypeOf page Is ColumnMappingPage Then
+            Me._resultPage.Dirty(True)
         End If
     End Sub
 

@@ -31,7 +31,7 @@ Friend Class MainTaskPage
         AddPage(New WebProfilePage())
         ' [waits on SharePointConnection.ImportForm's resources] AddPage(_moveFilesPage)
         AddPage(_taskPage)
-        ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, False))
+        AddPage(New ColumnMappingPage(_taskSettings, False))
         AddPage(_resultPage)
         AddPage(New FileOptionsPage(_taskSettings))
         AddPage(_filterPage)
@@ -48,8 +48,8 @@ Friend Class MainTaskPage
 
         If TypeOf page Is TaskPage Then
             Me._filterPage.Dirty(True)
-        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ColumnMappingPage Then
-            ' [waits on an App/Filters page, not built yet] Me._resultPage.Dirty(True)
+        ElseIf TypeOf page Is ColumnMappingPage Then
+            Me._resultPage.Dirty(True)
         ElseIf TypeOf page Is WebProfilePage Then
             ' [waits on SharePointConnection.ImportForm's resources] Me._moveFilesPage.Dirty(True)
             Me._settingsPage.Dirty(True)

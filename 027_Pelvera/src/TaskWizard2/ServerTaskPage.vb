@@ -14,7 +14,7 @@ Friend Class ServerTaskPage
     Private _settingsPage As SettingsPage
     Private _resultPage As ResultPage
     Private _excelMetadataPage As ExcelMetadataPage
-    ' [waits on an App/Filters page, not built yet] Private _columnMappingPage As ColumnMappingPage
+    Private _columnMappingPage As ColumnMappingPage
 
     Friend Sub New(ByVal settings As ImportModel.ContentSource)
         _taskSettings = settings
@@ -25,13 +25,13 @@ Friend Class ServerTaskPage
         _filterPage = New AdvancedFilterPage()
         _settingsPage = New SettingsPage(_taskSettings)
         _taskPage = New TaskPage(True, False)
-        ' [waits on an App/Filters page, not built yet] _columnMappingPage = New ColumnMappingPage(_taskSettings, False)
+        _columnMappingPage = New ColumnMappingPage(_taskSettings, False)
         _resultPage = New ResultPage(_taskSettings)
 
         AddPage(New DescriptionForm())
         AddPage(_excelMetadataPage)
         AddPage(_taskPage)
-        ' [waits on an App/Filters page, not built yet] AddPage(_columnMappingPage)
+        AddPage(_columnMappingPage)
         AddPage(_resultPage)
         AddPage(New ConfirmPage(_taskSettings))
         AddPage(New FileOptionsPage(_taskSettings))
@@ -46,8 +46,8 @@ Friend Class ServerTaskPage
         If TypeOf page Is TaskPage Then
             Me._filterPage.Dirty(True)
             Me._settingsPage.Dirty(True)
-        ' [waits on an App/Filters page, not built yet] ElseIf TypeOf page Is ColumnMappingPage Then
-            ' [waits on an App/Filters page, not built yet] Me._resultPage.Dirty(True)
+        ElseIf TypeOf page Is ColumnMappingPage Then
+            Me._resultPage.Dirty(True)
         ElseIf TypeOf page Is ExcelMetadataPage Then
             Me._settingsPage.Dirty(True)
             Me._taskPage.Dirty(True)

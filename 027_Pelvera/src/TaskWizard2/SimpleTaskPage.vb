@@ -25,7 +25,7 @@ Friend Class SimpleTaskPage
 
         AddPage(New DescriptionDialog())
         AddPage(_taskPage)
-        ' [waits on an App/Filters page, not built yet] AddPage(New ColumnMappingPage(_taskSettings, True))
+        AddPage(New ColumnMappingPage(_taskSettings, True))
         AddPage(New MigrationOptionsPage(_taskSettings))
         AddPage(_filterPage)
         AddPage(_settingsPage)
