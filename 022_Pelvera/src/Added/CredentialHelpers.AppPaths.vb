@@ -13,6 +13,19 @@ Namespace CredentialHelpers
             Return AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         End Function
 
+        ''' <summary>Splits an account DOMAIN\user (SiteWizard/SiteConnectionView's profile box) into its user and domain;
+        ''' an account without a domain gives an empty domain.</summary>
+        Public Shared Sub SplitDomain(ByVal account As String, ByRef userName As String, ByRef domain As String)
+            Dim separator As Integer = account.IndexOf("\"c)
+            If separator < 0 Then
+                userName = account
+                domain = String.Empty
+            Else
+                domain = account.Substring(0, separator)
+                userName = account.Substring(separator + 1)
+            End If
+        End Sub
+
         ''' <summary>Folder that the program started from.</summary>
         Public Shared ReadOnly Property StartupFolder As String
             Get

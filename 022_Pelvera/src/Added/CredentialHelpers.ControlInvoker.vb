@@ -30,6 +30,11 @@ Namespace CredentialHelpers
             Return Pelvera.DMS.GridView.LockWindowUpdate(handle)
         End Function
 
+        ''' <summary>The same redraw lock under the name that SiteWizard/ItemUpdateView calls at the start of Load.</summary>
+        Public Shared Function FreeMemory(ByVal handle As IntPtr) As Boolean
+            Return Pelvera.DMS.GridView.LockWindowUpdate(handle)
+        End Function
+
     End Class
 
 End Namespace

@@ -79,6 +79,19 @@ Namespace CredentialHelpers
             Return GetAllStoredUserProfileName(sortAsListed)
         End Function
 
+        ' The same calls under the names that SiteWizard/SiteConnectionView uses.
+        Public Shared Function GetCredentials(ByVal profile As String) As ICredentials
+            Return GetCredentialForSpecifiedUser(profile)
+        End Function
+
+        Public Shared Sub Add(ByVal profile As String, ByVal password As String)
+            Save(profile, password)
+        End Sub
+
+        Public Shared Function GetProfileNames(ByVal sortAsListed As Boolean) As String()
+            Return GetAllStoredUserProfileName(sortAsListed)
+        End Function
+
         ''' <summary>The account that runs the program (DOMAIN\user), which the page offers as the default context.</summary>
         Public Shared Function GlobalCredentialName() As String
             Return Environment.UserDomainName & "\" & Environment.UserName

@@ -1,3 +1,4 @@
+Imports RemoteWeb = Pelvera.SharePoint.Remoting.SPWeb
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.DocKIT.Management
 Imports Pelvera.DocKIT.AllList
@@ -38,7 +39,7 @@ Namespace DocKitTaskNavigation
             End Set
         End Property
 
-        Public Property SourceWeb() As RemoteWeb
+        Public Property SourceWeb() As RemoteWeb Implements ITaskWizardNavigator.SourceWeb
             Get
                 Return spSourceWeb
             End Get
@@ -47,7 +48,7 @@ Namespace DocKitTaskNavigation
             End Set
         End Property
 
-        Public Property DestinationWeb() As RemoteWeb
+        Public Property DestinationWeb() As RemoteWeb Implements ITaskWizardNavigator.DestinationWeb
             Get
                 Return spDestinationWeb
             End Get
@@ -243,7 +244,7 @@ Namespace DocKitTaskNavigation
         End Property
 
         Private _ConnectedList As ConnectedList
-        Public Property ConnectedList() As ConnectedList
+        Public Property ConnectedList() As ConnectedList Implements ITaskWizardNavigator.ConnectedList
             Get
                 Return Me._ConnectedList
             End Get

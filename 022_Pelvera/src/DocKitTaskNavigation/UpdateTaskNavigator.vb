@@ -53,7 +53,7 @@ Namespace DocKitTaskNavigation
         ''' Gets or sets the source web.
         ''' </summary>
         ''' <value>The source web.</value>
-        Public Property SourceWeb() As RemoteWeb
+        Public Property SourceWeb() As RemoteWeb Implements ITaskWizardNavigator.SourceWeb
             Get
                 Return spSourceWeb
             End Get
@@ -66,7 +66,7 @@ Namespace DocKitTaskNavigation
         ''' Gets or sets the dest web.
         ''' </summary>
         ''' <value>The dest web.</value>
-        Public Property DestinationWeb() As RemoteWeb
+        Public Property DestinationWeb() As RemoteWeb Implements ITaskWizardNavigator.DestinationWeb
             Get
                 Return spDestinationWeb
             End Get
@@ -106,7 +106,7 @@ Namespace DocKitTaskNavigation
         ''' Gets or sets the connected list.
         ''' </summary>
         ''' <value>The connected list.</value>
-        Public Property ConnectedList() As ConnectedList
+        Public Property ConnectedList() As ConnectedList Implements ITaskWizardNavigator.ConnectedList
             Get
                 Return _ConnectedList
             End Get

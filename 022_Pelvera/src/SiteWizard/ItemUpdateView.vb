@@ -1,3 +1,4 @@
+Imports RemoteWeb = Pelvera.SharePoint.Remoting.SPWeb
 Imports System.Net
 Imports System.Text
 Imports System.ServiceModel
@@ -384,7 +385,7 @@ Namespace SiteWizard
 
                         ' The services check is skipped for SharePoint 2007 sites. In that case
                         ' hasDocKITServices keeps its earlier value.
-                        If Me.m_Web.WebProxy.Version <> SPVersionFamily.SharePoint2007 Then
+                        If Me.m_Web.SPVersion <> SPVersionFamily.SharePoint2007 Then
                             Me.hasDocKITServices = SPWSHelper.CheckForDocKITServices(Me.m_Web.Url, Me.connectWS)
                             CType(Me.Navigator, ITaskWizardNavigator).HasDocKITServices = Me.hasDocKITServices
                         End If
@@ -616,9 +617,9 @@ Namespace SiteWizard
                     ' dialog is shown and nothing is reported.
                     If Me.m_remoteObjectType = RemoteObjectType.SPList Or Me.m_remoteObjectType = RemoteObjectType.Webs Then
                         If Not wizardBaseObject.ConnectedList Is Nothing Then
-                            newMetadata = New MetadataUpdateForm(wizardBaseObject.ConnectedList.GetColumns(), wizardBaseObject.ConnectedList, Me._tasksettings, Me.Navigator, Me.m_credential)
+                            newMetadata = New MetadataUpdateForm(wizardBaseObject.SourceWeb, wizardBaseObject.ConnectedList, Me._tasksettings, Me.Navigator, Me.m_credential)
                         Else
-                            newMetadata = New MetadataUpdateForm(Me.m_connectedList.GetColumns(), Me.m_connectedList, Me._tasksettings, Me.Navigator, Me.m_credential)
+                            newMetadata = New MetadataUpdateForm(Me.m_Web, Me.m_connectedList, Me._tasksettings, Me.Navigator, Me.m_credential)
                         End If
                     End If
                 Catch ex As Exception

@@ -1,3 +1,4 @@
+Imports RemoteWeb = Pelvera.SharePoint.Remoting.SPWeb
 Imports System.Data.SqlClient
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.Windows.Application.Logging
@@ -25,7 +26,7 @@ Namespace SiteWizard
         Dim Provider As StsProvider = Nothing
         Private authenticationMode As SPAuthenticationMode = Nothing
         Private TaskSettings As TaskSettings
-        Private selectionForm As New CredentialDialogs.ItemSelectionForm()
+        Private selectionForm As New ItemSelectionForm()
         Dim processValidate As Boolean = True
         Public Sub New(ByVal CopySiteBaseXmlDocument As String, ByVal taskSetting As TaskSettings)
             MyBase.New(CopySiteBaseXmlDocument)
@@ -97,7 +98,7 @@ Namespace SiteWizard
                 Return CInt(DestinationSitePassword)
             End Get
         End Property
-        Public ReadOnly Property Web As RemoteAccess.RemoteWeb
+        Public ReadOnly Property Web As RemoteWeb
             Get
                 Return Me.SPWeb
             End Get
@@ -204,7 +205,7 @@ Namespace SiteWizard
                     _credentials = CredentialHelpers.CredentialStore.GetCredentials(DestinationSiteUserName)
                 Else
                     DestinationSitePassword = PasswordTextBox.Text
-                    Common.AppPaths.SplitDomain(ProfileList.Text, DestinationSiteUserName, DestinationSiteDomain)
+                    AppPaths.SplitDomain(ProfileList.Text, DestinationSiteUserName, DestinationSiteDomain)
                     _credentials = New System.Net.NetworkCredential(DestinationSiteUserName, DestinationSitePassword, DestinationSiteDomain)
                 End If
             End If
@@ -338,8 +339,8 @@ Namespace SiteWizard
                     End If
 
                     'Create instances of Server Object Model web service.
-                    siteConnector = New Connections.SiteConnector(_credentials, BdcRecordLookup.RequestEncryptor.EncryptPayload(), authenticationMode, Provider, Me.FindForm())
-                    siteConnector.UseCsomApi(TaskSettings.DestinationSite.UseCsomApi)
+                    siteConnector = New SiteConnector(_credentials, BdcRecordLookup.RequestEncryptor.EncryptPayload(), authenticationMode, Provider, Me.FindForm())
+                    siteConnector.UseCsomApi = TaskSettings.DestinationSite.UseCsomApi
 
                     ' The cache is cleared only for REST, and before GetWeb creates the new
                     ' connection.
@@ -360,7 +361,7 @@ Namespace SiteWizard
                     End If
                     HandleOfficeAuthentication()
                 End If
-            Catch ex As RemoteAccess.OperationException
+            Catch ex As OperationException
                 If Not ex.InnerException Is Nothing Then
                     If TypeOf (ex.InnerException) Is SoapException Then
                         errorWhileValidating = DirectCast(ex.InnerException, SoapException).Detail.InnerText
@@ -436,10 +437,10 @@ Namespace SiteWizard
             ' service is logged and leaves IsOffice3Environment False.
             If Provider = StsProvider.REST AndAlso Not SPWeb Is Nothing Then
                 Dim baseUrl As String
-                Dim UserManagement As PipeServices.ActivityService
+                Dim UserManagement As ActivityService
                 Try
                     baseUrl = String.Format(Office365UserContextService)
-                    Using channelFactory As New ChannelFactory(Of PipeServices.ActivityService)(New NetNamedPipeBinding(NetNamedPipeSecurityMode.None), New EndpointAddress(baseUrl))
+                    Using channelFactory As New ChannelFactory(Of ActivityService)(New NetNamedPipeBinding(NetNamedPipeSecurityMode.None), New EndpointAddress(baseUrl))
                         UserManagement = channelFactory.CreateChannel()
                         If UserManagement.IsActive(SPWeb.Url) Then
                             IsOffice3Environment = True

@@ -161,6 +161,12 @@ Namespace Pelvera.SharePoint.Remoting
             Return Url
         End Function
 
+        ' The name under which 022's site page of another version (SiteWizard/SiteConnectionView) reads the web's
+        ' version: Version.
+        Public Function GetVersion() As SPVersion
+            Return Version
+        End Function
+
     End Class
 
 End Namespace
@@ -433,5 +439,18 @@ Namespace Pelvera.SharePoint.Remoting.UI
         End Property
 
     End Structure
+
+End Namespace
+
+' The version family under the name that 022's site page of another version (SiteWizard/SiteConnectionView) reads: Family.
+Namespace Pelvera.SharePoint.Remoting
+
+    Partial Public Class SPVersion
+
+        Public Function GetSharePointBaseVersion() As SPVersionFamily
+            Return Family
+        End Function
+
+    End Class
 
 End Namespace

@@ -16,5 +16,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Return Credentials
             End Get
         End Property
+
+        ' SiteWizard/ItemUpdateView (another version) sets the client object model switch and connects the web so.
+        Public Sub SetUseCsomApi(ByVal useCsom As Boolean)
+            UseCsomApi = useCsom
+        End Sub
+
+        Public Function ConnectSharePointSite(ByVal url As String, ByRef fileUrl As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As SPWeb
+            Return Connect(url, fileUrl, updater)
+        End Function
     End Class
 End Namespace

@@ -362,6 +362,8 @@ Namespace Pelvera.SharePoint.Remoting
         SPVersion2010 = SharePoint2010
         SP2013 = SharePoint2013
         MOSS2007 = SharePoint2007
+        ' 022's site page of another version (SiteWizard/SiteConnectionView) names the unknown family so.
+        Unknow = Unknown
         Sps2010 = SharePoint2010
         SharepointServer2010 = SharePoint2010
         MOSS2010 = SharePoint2010

@@ -91,6 +91,9 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         Default,
         Interactive,
         Provided,
-        ContextName
+        ContextName,
+        // 022's site page of another version (SiteWizard/SiteConnectionView): the current user and a stored profile.
+        Global = LoggedinUser,
+        Profile = ContextName
     }
 }

@@ -1,0 +1,47 @@
+using System.Xml.Serialization;
+using Pelvera.Dockit.AllList.Updating.Model;
+
+namespace Pelvera.DocKIT.AllList.Updating.Model
+{
+    /// <summary>
+    /// The names under which 022's other-version task wizard chain (TaskWizard/TaskWizardForm, DocKitTaskNavigation,
+    /// SiteWizard/ItemUpdateView) reads the task: the factory, the action type and its setter, the item list and the
+    /// target library.
+    /// </summary>
+    public partial class TaskSettings
+    {
+        /// <summary>TaskWizard/TaskWizardForm: opens the task as TaskSettingsFactory does.</summary>
+        public static TaskSettings __n7c6805c69d6f2747d1d935f8(string taskName, string taskType)
+        {
+            return TaskSettingsFactory(taskName, taskType);
+        }
+
+        /// <summary>TaskWizard/TaskWizardForm: sets the action type.</summary>
+        public void VmWtYZ(BaseActionType actionType)
+        {
+            TaskAction = actionType;
+        }
+
+        /// <summary>The navigators and ItemUpdateView: the action type.</summary>
+        [XmlIgnore]
+        public BaseActionType BaseActionType
+        {
+            get { return TaskAction; }
+            set { TaskAction = value; }
+        }
+
+        /// <summary>SiteWizard/ItemUpdateView: the items to update or delete (its ContentTable).</summary>
+        [XmlIgnore]
+        public UpdateItemsDataFile ContentManager
+        {
+            get { return UpdateItems; }
+        }
+
+        /// <summary>SiteWizard/ItemUpdateView: the destination library.</summary>
+        [XmlIgnore]
+        public string TargetLibraryUrl
+        {
+            get { return GetTargetListUrl(); }
+        }
+    }
+}
