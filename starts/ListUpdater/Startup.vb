@@ -7,6 +7,7 @@
 '                                                                (its sub task type, e.g. Update) the third argument names
 '     ListUpdater.exe <task> <task type> copy <new task name>    the task copier (022 ActivityLogExport.TaskCopier)
 '     ListUpdater.exe <task> <task type> results <log folder>    a run's results viewer (Startup.Results.vb)
+' The task types of 022's other-version wizard open that wizard (Startup.OtherVersion.vb).
 ' A saved task runs through 002 (AppText.exe <task>).
 Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.Windows.Application.Usage
@@ -50,6 +51,9 @@ Partial Module Startup
             Return CopyTask(taskName, taskType, arguments(3))
         End If
         If IsResultsVerb(arguments) Then Return ShowTaskResults(taskName, taskType, arguments(3))
+        If arguments.Length <= 3 AndAlso IsOtherVersionTaskType(taskType) Then
+            Return ShowOtherVersionWizard(taskName, taskType, If(arguments.Length = 3, arguments(2), String.Empty))
+        End If
         If arguments.Length <= 3 Then
             Return ShowTaskWizard(taskName, taskType, If(arguments.Length = 3, arguments(2), String.Empty))
         End If

@@ -1,4 +1,5 @@
-' t22e measure
+' String table members of TaskWizard.ResourceStrings that 022's other-version task wizard (TaskWizard/TaskWizardForm,
+' compiled in 022_Pelvera/chain) reads and no file holds: placeholders that return their own name.
 Namespace TaskWizard
 Partial Public NotInheritable Class ResourceStrings
     Public Shared Function [bom](ParamArray args As Object()) As String
