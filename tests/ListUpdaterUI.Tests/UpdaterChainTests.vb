@@ -5,8 +5,8 @@ Imports Pelvera.Windows.Application.Logging
 
 ''' <summary>
 ''' Job 3, copy/move files into a library with metadata from a lookup file: the other version's update task navigator
-''' (DocKitTaskNavigation/UpdateTaskNavigator) that its host TaskWizard/TaskWizardForm creates for the task types
-''' CopyAndMove, CopyAndUpdate and Synchronize (the host is out of the build: README).
+''' (DocKitTaskNavigation/UpdateTaskNavigator), which its host TaskWizard/TaskWizardForm2 creates for the SPQuery task type
+''' (the start's path: UpdaterOtherVersionTests), and which pages the actions CopyAndMove, CopyAndUpdate and Synchronize.
 ''' </summary>
 Public Class UpdaterChainTests
 
