@@ -7,7 +7,6 @@ Imports CollectionModel
 Imports AppHost
 
 Namespace ActivityLogExport
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MappingSettingsForm
     Inherits System.Windows.Forms.Form
     Implements IColumnEditor, IColumnPage, IFormState

@@ -7,7 +7,6 @@ Imports Logging
 Imports MetadataViewer
 
 Namespace ActivityLogExport
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MappingSettingsForm
     Inherits System.Windows.Forms.Form
     Implements IColumnEditor, IColumnPage, IFormState

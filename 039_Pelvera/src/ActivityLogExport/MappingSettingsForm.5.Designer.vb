@@ -1,5 +1,4 @@
 Namespace ActivityLogExport
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MappingSettingsForm
     Inherits System.Windows.Forms.Form
 

@@ -5,13 +5,11 @@ Imports Utilities
 Imports Pelvera.XPlica
 
 Namespace ActivityLogExport
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class MappingSettingsForm
     Inherits System.Windows.Forms.Form
     Implements IColumnEditor, IColumnPage, IFormState
 
 #Region "Properties"
-    Private WithEvents processStatusUpdater As ProgressReporter
 #End Region
 
 #Region "Private functions"

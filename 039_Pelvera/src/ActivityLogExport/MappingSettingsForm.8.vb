@@ -90,7 +90,7 @@ Partial Public Class MappingSettingsForm
                     errorDialog.ErrorInfo = ex
                     ' Invoke runs ShowError on the thread that owns this form's handle, so the
                     ' dialog is created on the UI thread even when this handler runs elsewhere.
-                    Me.Invoke(New Func(Of DialogResult)(AddressOf errorDialog.ShowError))
+                    Me.Invoke(New Func(Of DialogResult)(Function() errorDialog.ShowError))
                     LogManager.GetLogger().WriteToLog(Strings2.fcs(), Strings2.hzg(), errorDialog.ErrorInfo.Message)
                 Finally
                     processStatusUpdater.__n31a2719482419b0b956ec4ca(False)
@@ -272,7 +272,7 @@ Partial Public Class MappingSettingsForm
         RemoveSelectedItem()
     End Sub
 
-    Public Property Destination() As String
+    Public Property Destination() As String Implements IFormState.Destination
         Get
             Return _destination
         End Get
@@ -281,7 +281,7 @@ Partial Public Class MappingSettingsForm
         End Set
     End Property
 
-    Public Property SourceType() As String
+    Public Property SourceType() As String Implements IFormState.SourceType
         Get
             Return _sourceType
         End Get
@@ -290,7 +290,7 @@ Partial Public Class MappingSettingsForm
         End Set
     End Property
 
-    Public Property Source() As String
+    Public Property Source() As String Implements IFormState.Source
         Get
             Return _source
         End Get
@@ -299,7 +299,7 @@ Partial Public Class MappingSettingsForm
         End Set
     End Property
 
-    Public Property AlternateValue() As String
+    Public Property AlternateValue() As String Implements IFormState.AlternateValue
         Get
             Return _alternateValue
         End Get
@@ -308,7 +308,7 @@ Partial Public Class MappingSettingsForm
         End Set
     End Property
 
-    Public Property ISFile() As Boolean
+    Public Property ISFile() As Boolean Implements IFormState.ISFile
         Get
             Return _isFile
         End Get
@@ -317,7 +317,7 @@ Partial Public Class MappingSettingsForm
         End Set
     End Property
 
-    Public Property ISCustomField() As Boolean
+    Public Property ISCustomField() As Boolean Implements IFormState.ISCustomField
         Get
             Return _isCustomField
         End Get
@@ -388,15 +388,15 @@ Partial Public Class MappingSettingsForm
     ''' For example, with totalItems 5 and currentIndex 4, CanMoveNext is True and CanMovePrevious
     ''' is False.
     ''' </summary>
-    Public Function CanMoveNext() As Boolean
+    Public Function CanMoveNext() As Boolean Implements IColumnPage.CanMoveNext
         Return currentIndex > 0
     End Function
 
-    Public Function CanMovePrevious() As Boolean
+    Public Function CanMovePrevious() As Boolean Implements IColumnPage.CanMovePrevious
         Return (totalItems - 1) > currentIndex
     End Function
 
-    Public Function DoNext() As Boolean
+    Public Function DoNext() As Boolean Implements IColumnPage.DoNext
         Dim result As Boolean = False
         If CanMoveNext() Then
             currentIndex = currentIndex - 1
@@ -408,19 +408,19 @@ Partial Public Class MappingSettingsForm
         Return result
     End Function
 
-    Public Function IsFileContentApprovalEnabled() As Boolean
+    Public Function IsFileContentApprovalEnabled() As Boolean Implements IColumnPage.IsFileContentApprovalEnabled
         ' This reads the row at fixed position 14, so SettingsListView must hold at least 15 rows
         ' or the call throws. The setting counts as enabled whenever the text differs from
         ' Strings2.emz().
         Return Not (SettingsListView.Items(14).SubItems(1).Text = Strings2.emz())
     End Function
 
-    Public Function IsFolderContentApprovalEnabled() As Boolean
+    Public Function IsFolderContentApprovalEnabled() As Boolean Implements IColumnPage.IsFolderContentApprovalEnabled
         ' This reads the row at fixed position 6, with the same rule as the file check.
         Return Not (SettingsListView.Items(6).SubItems(1).Text = Strings2.emz())
     End Function
 
-    Public Function DoPrevious() As Boolean
+    Public Function DoPrevious() As Boolean Implements IColumnPage.DoPrevious
         Dim result As Boolean = False
         If CanMovePrevious() Then
             currentIndex = currentIndex + 1
@@ -437,7 +437,7 @@ Partial Public Class MappingSettingsForm
     ''' and the first match wins. The result is False when nothing matches, and a Nothing argument
     ''' throws on Trim.
     ''' </summary>
-    Public Function DoSelect(ByVal destination As String) As Boolean
+    Public Function DoSelect(ByVal destination As String) As Boolean Implements IColumnPage.DoSelect
         Dim result As Boolean = False
         For Each item As ListViewItem In SettingsListView.Groups(2).Items
             If String.Equals(item.Text, destination.Trim(), StringComparison.InvariantCultureIgnoreCase) Then
@@ -476,7 +476,7 @@ Partial Public Class MappingSettingsForm
         currentMappingSettings.__nae8954d00b42c4f72eb3491d()
     End Sub
 
-    Public Sub ModifyListView(ByVal destination As String, ByVal sourcetype As String, ByVal source As String, ByVal defaultvalue As String, ByVal isItemExists As Boolean)
+    Public Sub ModifyListView(ByVal destination As String, ByVal sourcetype As String, ByVal source As String, ByVal defaultvalue As String, ByVal isItemExists As Boolean) Implements IColumnPage.ModifyListView
         Try
             ' Exceptions from UpdateListItem are logged, not rethrown. The Finally marks settings
             ' as changed even when the update failed.

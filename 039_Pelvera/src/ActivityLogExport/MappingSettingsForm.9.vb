@@ -2,7 +2,6 @@ Imports Pelvera.XPlica
 Imports Logging
 
 Namespace ActivityLogExport
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MappingSettingsForm
     Inherits System.Windows.Forms.Form
     Implements AppHost.IColumnEditor, AppHost.IColumnPage, AppHost.IFormState

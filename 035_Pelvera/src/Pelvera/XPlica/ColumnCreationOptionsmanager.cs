@@ -12,7 +12,7 @@ namespace Pelvera.XPlica
     /// </summary>
     [Serializable]
     [XmlType("ColumnCreationOptionManager", Namespace = @"http://schemas.pelvera.com/XPlica2010/columnmapping/")]
-    public class ColumnCreationOptionsmanager : MappingBase
+    public partial class ColumnCreationOptionsmanager : MappingBase
     {
         public ColumnCreationOptionsmanager() :
             base("")

@@ -70,7 +70,7 @@ namespace Pelvera.XPlica
     /// </summary>
     [Serializable]
     [XmlType("ColumnStoreManager", Namespace = @"http://schemas.pelvera.com/XPlica2010/ColumnStoreManager/")]
-    public class ColumnStoreManager : ColumnStoreManagerBase  
+    public partial class ColumnStoreManager : ColumnStoreManagerBase  
     {
 
         [XmlElement]

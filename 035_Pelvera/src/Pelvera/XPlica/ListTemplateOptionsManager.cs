@@ -8,7 +8,7 @@ namespace Pelvera.XPlica
 {
     [Serializable]
     [XmlType("ListTemplateOptionsManager", Namespace = "http://schemas.pelvera.example/XPlica2010/listcreationtemplates/")]
-    public class ListTemplateOptionsManager : MappingBase
+    public partial class ListTemplateOptionsManager : MappingBase
     {
         [XmlIgnore]
         public TemplatePair TemplatePair = new TemplatePair();

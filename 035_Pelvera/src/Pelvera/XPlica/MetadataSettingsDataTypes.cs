@@ -30,7 +30,16 @@ namespace Pelvera.XPlica
         // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
         TakeNameFromList = TakeFromColumn,
         TakeNameFromFile = 5,
-        definebyFilepathmapping = 6
+        definebyFilepathmapping = 6,
+        // The names that 039's mapping templates window (ActivityLogExport.MappingSettingsForm) uses (another version's
+        // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        UseOriginalFile = PreserveAfterEncoding,
+        UseExistingName = PreserveAfterEncoding,
+        UpdateWithSharePointValue = SharePointEncodingRules,
+        UseNewName = SetManually,
+        Changeto = SetManually,
+        Prefixwith = 7,
+        ReplaceFilename = 8
     }
 
     /// <summary>
@@ -81,7 +90,18 @@ namespace Pelvera.XPlica
         All = FromSource,
         Specify = FromSharePoint,
         None = DoNotImport,
-        MetadataBased = MapToExisting
+        MetadataBased = MapToExisting,
+        // The names that 039's mapping templates window (ActivityLogExport.MappingSettingsForm) uses (another version's
+        // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        Default = FromSource,
+        UseDefaultContentType = SharePointColumn,
+        UseExistingContentType = MapToExisting,
+        UseNewContentType = FromSharePoint,
+        AlternateValue = FromSharePoint,
+        Changeto = FromSharePoint,
+        NotApply = DoNotImport,
+        Prefixwith = 6,
+        Suffixwith = 7
     }
 
     /// <summary>
@@ -103,7 +123,12 @@ namespace Pelvera.XPlica
         SharePointColumn,
         /// <summary>
         /// Approver comments are not imported (018's runner, TaskRunnerCore.15 and .38).</summary>
-        DoNotImport
+        DoNotImport,
+        // The names that 039's mapping templates window (ActivityLogExport.MappingSettingsForm) uses (another version's
+        // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        Changeto = FromSharePoint,
+        Prefixwith = 4,
+        Suffixwith = 5
     }
 
     /// <summary>
@@ -146,7 +171,18 @@ namespace Pelvera.XPlica
         // The names that 039's publish wizard date page uses: the date from a column of the metadata file, and the
         // current date (a value of its own: no date of the source or the file is set).
         CreatedDate = ExternalColumn,
-        CurrentDate = 6
+        CurrentDate = 6,
+        // The names that 039's mapping templates window (ActivityLogExport.MappingSettingsForm) uses (another version's
+        // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        Import = SharePointColumn,
+        UseLastUpdatedDate = SharePointColumn,
+        Default = NotApplicable,
+        NotApply = NotApplicable,
+        AlternateValue = Specified,
+        Changeto = Specified,
+        UseCurrentSystemDateAndTime = CurrentDate,
+        SystemDate = CurrentDate,
+        Prefixwith = 7
     }
 
     /// <summary>
@@ -186,7 +222,18 @@ namespace Pelvera.XPlica
         // The names that 039's publish wizard date page uses: the date from a column of the metadata file, and the
         // current date (a value of its own: no date of the source or the file is set).
         CreatedDate = ExternalColumn,
-        CurrentDate = 6
+        CurrentDate = 6,
+        // The names that 039's mapping templates window (ActivityLogExport.MappingSettingsForm) uses (another version's
+        // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        Import = SharePointColumn,
+        Default = NotApplicable,
+        NotApply = NotApplicable,
+        UseDefault = NotApplicable,
+        AlternateValue = Specified,
+        Changeto = Specified,
+        UseCurrentUserDetails = 7,
+        SystemUser = 7,
+        Prefixwith = 8
     }
 
     /// <summary>
@@ -216,6 +263,11 @@ namespace Pelvera.XPlica
         /// Approval status metadata will be mapped to a status column in SharePoint.
         /// </summary>
         SharePointColumn,
+        // The names that 039's mapping templates window (ActivityLogExport.MappingSettingsForm) uses (another version's
+        // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        NotApply = DoNotImport,
+        Prefixwith = 5,
+        Suffixwith = 6
     }
 
     /// <summary>
@@ -240,7 +292,17 @@ namespace Pelvera.XPlica
         None = DoNotImport,
         Staticvalue = SpecificComment,
         Destinationonly = 3,
-        Append = 4
+        Append = 4,
+        // The names that 039's mapping templates window (ActivityLogExport.MappingSettingsForm) uses (another version's
+        // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        Default = FromSource,
+        UseExistingCheckInComment = FromSource,
+        UseXPlicaCheckInComment = DoNotImport,
+        UseNewCheckInComment = SpecificComment,
+        AlternateValue = SpecificComment,
+        Changeto = SpecificComment,
+        Prefixwith = 5,
+        Suffixwith = Append
     }
 
     // Type of the Alternate value - File/Folder Created/Modified by/date
@@ -285,5 +347,10 @@ namespace Pelvera.XPlica
         /// Specifies alternate value for Folder Modified Date.
         /// </summary>
         FolderModifiedDate,
+        // The names that 039's mapping templates window (ActivityLogExport.MappingSettingsForm) uses (another version's
+        // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        SystemAccount = 8,
+        UserInformationList = 9,
+        LookupListValue = 10
     }
 }

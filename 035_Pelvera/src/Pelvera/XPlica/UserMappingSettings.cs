@@ -9,7 +9,7 @@ namespace Pelvera.XPlica
 {
     [Serializable]
     [XmlType("UserMappingSettings", Namespace = "http://schemas.pelvera.com/xplica2010/usermappingsettings/")]
-    public class UserMappingSettings : MappingBase
+    public partial class UserMappingSettings : MappingBase
     {
         [XmlIgnore]
         public MappingDomains MappingDomains = new MappingDomains();

@@ -26,6 +26,8 @@ Namespace Pelvera.Windows.Application.UI
         ' and its ActivityExport MappingForm the square brackets so.
         Squares = SquareBrackets
         IncludeAllParentheses = FlowerBraces
+        ' 039's column mapping editor (ActivityLogExport.MappingEditorForm) asks for the fields after its value: the braces style.
+        RightSide = FlowerBraces
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
@@ -67,6 +69,8 @@ Namespace Pelvera.Windows.Application.UI
         UseSeparateThread = CreateNewThreadEverytime
         ' 027's SourceBrowserForm runs its folder scans as a long process on a thread of their own.
         IsLongProcess = CreateNewThreadEverytime
+        ' 039's mapping templates window (MappingSettingsForm): a new thread for every process.
+        OnlyForEveryProcessThread = CreateNewThreadEverytime
         ' 039's item selection page (ItemsExportView): a new thread.
         BackgroundWorker = CreateNewThreadEverytime
         ' 027's SelectItemsDialog runs its listings on one (a new thread).

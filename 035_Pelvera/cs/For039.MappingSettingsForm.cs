@@ -1,0 +1,104 @@
+// The mapping templates under the names 039's mapping templates window (ActivityLogExport.MappingSettingsForm) calls
+// them by (another version's store API): a template of that name – the saved one, or a new one when none is saved –
+// (create – For039.MappingSettings.cs –, Create, Retrieve, Load, New and the hashed LoadOrCreate), emptied (ResetMapping), renamed before it is saved under
+// the new name (Rename), deleted (DeleteMapping) and saved (the hashed Save). The SharePoint templates, not Office 365's.
+namespace Pelvera.XPlica
+{
+    public partial class MappingSettings
+    {
+        public static MappingSettings Retrieve(string templateName) { return CreateInstance(templateName, false); }
+        public static MappingSettings Load(string templateName) { return CreateInstance(templateName, false); }
+        public static MappingSettings __n7c6805c69d6f2747d1d935f8(string templateName) { return CreateInstance(templateName, false); }
+        public void __nae8954d00b42c4f72eb3491d() { Save(); }
+        public void Rename(string templateName) { TemplateName = templateName; }
+        public void ResetMapping(string templateName)
+        {
+            TemplateName = templateName;
+            ColumnMapping.columns.Clear();
+        }
+        public bool DeleteMapping(string templateName) { return DeleteTemplate(templateName, false); }
+    }
+
+    public partial class UserMappingSettings
+    {
+        public static UserMappingSettings Create(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
+        public static UserMappingSettings Retrieve(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
+        public static UserMappingSettings __n7c6805c69d6f2747d1d935f8(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
+        public void __nae8954d00b42c4f72eb3491d(bool isUserFile, bool isDomainFile, bool isPermissionFile) { Save(isUserFile, isDomainFile, isPermissionFile); }
+        public void Rename(string templateName) { TemplateName = templateName; }
+        public void ResetMapping(string templateName)
+        {
+            TemplateName = templateName;
+            PermissionsMapping.DomainsList.Clear();
+            PermissionsMapping.UsersList.Clear();
+            PermissionsMapping.PermissionsList.Clear();
+        }
+        public bool DeleteMapping(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return DeleteTemplate(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
+    }
+
+    public partial class ColumnCreationOptionsmanager
+    {
+        public static ColumnCreationOptionsmanager Create(string templateName) { return CreateInstance(templateName, false); }
+        public static ColumnCreationOptionsmanager Retrieve(string templateName) { return CreateInstance(templateName, false); }
+        public static ColumnCreationOptionsmanager Load(string templateName) { return CreateInstance(templateName, false); }
+        public static ColumnCreationOptionsmanager New(string templateName) { return new ColumnCreationOptionsmanager(templateName); }
+        public void Rename(string templateName) { TemplateName = templateName; }
+        public void ResetMapping(string templateName)
+        {
+            TemplateName = templateName;
+            columnOption.columns.Clear();
+        }
+        public bool DeleteMapping(string templateName) { return DeleteTemplate(templateName, false); }
+    }
+
+    public partial class ListTemplateOptionsManager
+    {
+        public static ListTemplateOptionsManager Create(string templateName) { return CreateInstance(templateName, false); }
+        public static ListTemplateOptionsManager Retrieve(string templateName) { return CreateInstance(templateName, false); }
+        public static ListTemplateOptionsManager Load(string templateName) { return CreateInstance(templateName, false); }
+        public void Rename(string templateName) { TemplateName = templateName; }
+        public void ResetMapping(string templateName)
+        {
+            TemplateName = templateName;
+            Templates.MappedTemplates.Clear();
+        }
+        public bool DeleteMapping(string templateName) { return DeleteTemplate(templateName, false); }
+    }
+
+    public partial class ColumnStoreManager
+    {
+        public static ColumnStoreManager Retrieve() { return CreateInstance(); }
+        public static ColumnStoreManager New() { return CreateInstance(); }
+    }
+}
+
+// Whether a template of that name is saved (039's MetadataViewer.MappingOptionsForm checks a new template's name), and
+// the column stores under the names 039's column editors load them by.
+namespace Pelvera.XPlica
+{
+    public partial class MappingSettings
+    {
+        public static bool Exists(string templateName) { return IsTemplateExists(templateName, false); }
+    }
+
+    public partial class UserMappingSettings
+    {
+        public static bool Exists(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return IsTemplateExists(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
+    }
+
+    public partial class ColumnCreationOptionsmanager
+    {
+        public static bool Exists(string templateName) { return IsTemplateExists(templateName, false); }
+    }
+
+    public partial class ListTemplateOptionsManager
+    {
+        public static bool Exists(string templateName) { return IsTemplateExists(templateName, false); }
+    }
+
+    public partial class ColumnStoreManager
+    {
+        public static ColumnStoreManager Load() { return CreateInstance(); }
+        public static ColumnStoreManager GetProperColumnManager() { return CreateInstance(); }
+    }
+}

@@ -1,0 +1,465 @@
+' ActivityLogExport.MappingSettingsForm's designer half: the first commit declares parts of its window in four designer
+' halves (MappingSettingsForm.designer.vb, .2-.5.Designer.vb) but holds no InitializeComponent in any file, and its code
+' uses controls no half declares. Written here in its plainest form: the settings tree beside the tab control whose
+' eleven pages the constructor captures by position (domain, user, default, mapping, BCS, metadata, column store, bulk
+' attribute, list template, select-node, permission – MappingSettingsForm.2.vb ShowTabPage), each page's grids, lists,
+' text boxes and buttons; the tree's root groups; and the handlers the form's files hold and no code joins, joined to
+' the controls and events their names and arguments name. The controls the other halves declare and the code never
+' reads are left uncreated. One control under several names in the halves is joined (properties below).
+Namespace ActivityLogExport
+Partial Class MappingSettingsForm
+
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents SettingsTabControl As System.Windows.Forms.TabControl
+    Friend WithEvents DomainTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents UserTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents SelectNodeTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents PermissionTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents MappingTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents ListTemplateTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents ColumnStoreTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents BulkAttributeTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents BcsTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents DefaultTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents NavigationTreeView As System.Windows.Forms.TreeView
+    Friend WithEvents listMappedColumns As System.Windows.Forms.ListView
+    Friend WithEvents MetadataListView As System.Windows.Forms.ListView
+    Friend WithEvents SettingsListView As System.Windows.Forms.ListView
+    Friend WithEvents MetadataValuesLstVw As System.Windows.Forms.ListView
+    Friend WithEvents OverviewListView As System.Windows.Forms.ListView
+    Friend WithEvents olvMapColumns As System.Windows.Forms.ListView
+    Friend WithEvents listsListView As System.Windows.Forms.ListView
+    Friend WithEvents mappingGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents listMappingGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents uwvView As System.Windows.Forms.DataGridView
+    Friend WithEvents Lsview As System.Windows.Forms.DataGridView
+    Friend WithEvents ColumnRowsGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents TemplateGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents PropertiesGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents ItemsGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents valueTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents nameTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents txtTargetValue As System.Windows.Forms.TextBox
+    Friend WithEvents txtSourceValue As System.Windows.Forms.TextBox
+    Friend WithEvents sharePointColumnsTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents metadataColumnsTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents textBoxSharePointColumn As System.Windows.Forms.TextBox
+    Friend WithEvents textBoxMetadataColumnName As System.Windows.Forms.TextBox
+    Friend WithEvents ColumnValueTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ColumnNameTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents removeColumnOptionButton As System.Windows.Forms.Button
+    Friend WithEvents removeButton As System.Windows.Forms.Button
+    Friend WithEvents clearColumnOptionsButton As System.Windows.Forms.Button
+    Friend WithEvents clearButton As System.Windows.Forms.Button
+    Friend WithEvents EditColumnRowButton As System.Windows.Forms.Button
+    Friend WithEvents DeleteNodeButton As System.Windows.Forms.Button
+    Friend WithEvents DeleteColumnRowButton As System.Windows.Forms.Button
+    Friend WithEvents DeleteAllNodesButton As System.Windows.Forms.Button
+    Friend WithEvents removeListMappingButton As System.Windows.Forms.Button
+    Friend WithEvents clearListMappingsButton As System.Windows.Forms.Button
+    Friend WithEvents btnRemoveEntry As System.Windows.Forms.Button
+    Friend WithEvents btnEditEntry As System.Windows.Forms.Button
+    Friend WithEvents MappingRemoveButton As System.Windows.Forms.Button
+    Friend WithEvents MappingAddButton As System.Windows.Forms.Button
+    Friend WithEvents ExportColumnRowsButton As System.Windows.Forms.Button
+    Friend WithEvents EditNodeButton As System.Windows.Forms.Button
+    Friend WithEvents AddTemplateButton As System.Windows.Forms.Button
+    Friend WithEvents AddColumnRowButton As System.Windows.Forms.Button
+    Friend WithEvents saveListMappingButton As System.Windows.Forms.Button
+    Friend WithEvents configureButton As System.Windows.Forms.Button
+    Friend WithEvents btnSaveEntry As System.Windows.Forms.Button
+    Friend WithEvents addButton3 As System.Windows.Forms.Button
+    Friend WithEvents addButton2 As System.Windows.Forms.Button
+    Friend WithEvents ImportColumnRowsButton As System.Windows.Forms.Button
+    Friend WithEvents EditTemplateButton As System.Windows.Forms.Button
+    Friend WithEvents EditColumnOptionButton As System.Windows.Forms.Button
+    Friend WithEvents DeleteTemplateButton As System.Windows.Forms.Button
+    Friend WithEvents DeleteColumnOptionButton As System.Windows.Forms.Button
+    Friend WithEvents ClearColumnRowsButton As System.Windows.Forms.Button
+    Friend WithEvents addUpdateButton As System.Windows.Forms.Button
+    Friend WithEvents AddNodeButton As System.Windows.Forms.Button
+    Friend WithEvents SettingsTypeLabel As System.Windows.Forms.Label
+    Friend WithEvents SecondContentHostPanel As System.Windows.Forms.Panel
+    Friend WithEvents NodeButtonsPanel As System.Windows.Forms.Panel
+    Friend WithEvents DomainTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents UserTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents DefaultTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents MappingTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents BcsTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents SettingsTabRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents ColumnStoreTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents BulkAttributeTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents ListTemplateTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents SelectNodeTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents PermissionTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents InputRow As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents imgheight As System.Windows.Forms.ImageList
+    Friend WithEvents MetadataImageList As System.Windows.Forms.ImageList
+
+    ' The same tree, tab control and column store under the names other halves use.
+    Private ReadOnly Property treeView1 As System.Windows.Forms.TreeView
+        Get
+            Return NavigationTreeView
+        End Get
+    End Property
+    Private ReadOnly Property SettingsTreeView As System.Windows.Forms.TreeView
+        Get
+            Return NavigationTreeView
+        End Get
+    End Property
+    Private ReadOnly Property FolderTreeView As System.Windows.Forms.TreeView
+        Get
+            Return NavigationTreeView
+        End Get
+    End Property
+    Private ReadOnly Property MainTabControl As System.Windows.Forms.TabControl
+        Get
+            Return SettingsTabControl
+        End Get
+    End Property
+    Private ReadOnly Property ColumnDataStore As AppHost.DataSourceHelper
+        Get
+            Return columnSource
+        End Get
+    End Property
+    Private ReadOnly Property SharePointContext As Pelvera.XPlica.ColumnStoreManager
+        Get
+            Return columnStore
+        End Get
+    End Property
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.SettingsTabControl = New System.Windows.Forms.TabControl()
+        Me.DomainTabPage = New System.Windows.Forms.TabPage()
+        Me.UserTabPage = New System.Windows.Forms.TabPage()
+        Me.SelectNodeTabPage = New System.Windows.Forms.TabPage()
+        Me.PermissionTabPage = New System.Windows.Forms.TabPage()
+        Me.MappingTabPage = New System.Windows.Forms.TabPage()
+        Me.ListTemplateTabPage = New System.Windows.Forms.TabPage()
+        Me.ColumnStoreTabPage = New System.Windows.Forms.TabPage()
+        Me.BulkAttributeTabPage = New System.Windows.Forms.TabPage()
+        Me.BcsTabPage = New System.Windows.Forms.TabPage()
+        Me.DefaultTabPage = New System.Windows.Forms.TabPage()
+        Me.NavigationTreeView = New System.Windows.Forms.TreeView()
+        Me.listMappedColumns = New System.Windows.Forms.ListView()
+        Me.MetadataListView = New System.Windows.Forms.ListView()
+        Me.SettingsListView = New System.Windows.Forms.ListView()
+        Me.MetadataValuesLstVw = New System.Windows.Forms.ListView()
+        Me.OverviewListView = New System.Windows.Forms.ListView()
+        Me.olvMapColumns = New System.Windows.Forms.ListView()
+        Me.listsListView = New System.Windows.Forms.ListView()
+        Me.mappingGrid = New System.Windows.Forms.DataGridView()
+        Me.listMappingGrid = New System.Windows.Forms.DataGridView()
+        Me.uwvView = New System.Windows.Forms.DataGridView()
+        Me.Lsview = New System.Windows.Forms.DataGridView()
+        Me.ColumnRowsGrid = New System.Windows.Forms.DataGridView()
+        Me.TemplateGrid = New System.Windows.Forms.DataGridView()
+        Me.PropertiesGrid = New System.Windows.Forms.DataGridView()
+        Me.ItemsGrid = New System.Windows.Forms.DataGridView()
+        Me.valueTextBox = New System.Windows.Forms.TextBox()
+        Me.nameTextBox = New System.Windows.Forms.TextBox()
+        Me.txtTargetValue = New System.Windows.Forms.TextBox()
+        Me.txtSourceValue = New System.Windows.Forms.TextBox()
+        Me.sharePointColumnsTextBox = New System.Windows.Forms.TextBox()
+        Me.metadataColumnsTextBox = New System.Windows.Forms.TextBox()
+        Me.textBoxSharePointColumn = New System.Windows.Forms.TextBox()
+        Me.textBoxMetadataColumnName = New System.Windows.Forms.TextBox()
+        Me.ColumnValueTextBox = New System.Windows.Forms.TextBox()
+        Me.ColumnNameTextBox = New System.Windows.Forms.TextBox()
+        Me.removeColumnOptionButton = New System.Windows.Forms.Button()
+        Me.removeButton = New System.Windows.Forms.Button()
+        Me.clearColumnOptionsButton = New System.Windows.Forms.Button()
+        Me.clearButton = New System.Windows.Forms.Button()
+        Me.EditColumnRowButton = New System.Windows.Forms.Button()
+        Me.DeleteNodeButton = New System.Windows.Forms.Button()
+        Me.DeleteColumnRowButton = New System.Windows.Forms.Button()
+        Me.DeleteAllNodesButton = New System.Windows.Forms.Button()
+        Me.removeListMappingButton = New System.Windows.Forms.Button()
+        Me.clearListMappingsButton = New System.Windows.Forms.Button()
+        Me.btnRemoveEntry = New System.Windows.Forms.Button()
+        Me.btnEditEntry = New System.Windows.Forms.Button()
+        Me.MappingRemoveButton = New System.Windows.Forms.Button()
+        Me.MappingAddButton = New System.Windows.Forms.Button()
+        Me.ExportColumnRowsButton = New System.Windows.Forms.Button()
+        Me.EditNodeButton = New System.Windows.Forms.Button()
+        Me.AddTemplateButton = New System.Windows.Forms.Button()
+        Me.AddColumnRowButton = New System.Windows.Forms.Button()
+        Me.saveListMappingButton = New System.Windows.Forms.Button()
+        Me.configureButton = New System.Windows.Forms.Button()
+        Me.btnSaveEntry = New System.Windows.Forms.Button()
+        Me.addButton3 = New System.Windows.Forms.Button()
+        Me.addButton2 = New System.Windows.Forms.Button()
+        Me.ImportColumnRowsButton = New System.Windows.Forms.Button()
+        Me.EditTemplateButton = New System.Windows.Forms.Button()
+        Me.EditColumnOptionButton = New System.Windows.Forms.Button()
+        Me.DeleteTemplateButton = New System.Windows.Forms.Button()
+        Me.DeleteColumnOptionButton = New System.Windows.Forms.Button()
+        Me.ClearColumnRowsButton = New System.Windows.Forms.Button()
+        Me.addUpdateButton = New System.Windows.Forms.Button()
+        Me.AddNodeButton = New System.Windows.Forms.Button()
+        Me.SettingsTypeLabel = New System.Windows.Forms.Label()
+        Me.SecondContentHostPanel = New System.Windows.Forms.Panel()
+        Me.NodeButtonsPanel = New System.Windows.Forms.Panel()
+        Me.DomainTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.UserTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.DefaultTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.MappingTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.BcsTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.SettingsTabRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.ColumnStoreTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.BulkAttributeTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.ListTemplateTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.SelectNodeTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.PermissionTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.InputRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.imgheight = New System.Windows.Forms.ImageList(Me.components)
+        Me.MetadataImageList = New System.Windows.Forms.ImageList(Me.components)
+        Me.RecordsGrid = New System.Windows.Forms.DataGridView()
+        Me.EditableGrid = New System.Windows.Forms.DataGridView()
+        Me.UserMappingGrid = New System.Windows.Forms.DataGridView()
+        Me.SiteListGrid = New System.Windows.Forms.DataGridView()
+        Me.SettingsTab = New System.Windows.Forms.TabPage()
+        Me.MainSplitContainer = New System.Windows.Forms.SplitContainer()
+        Me.MainSplitContainer.SuspendLayout()
+        Me.SettingsTabControl.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        ' the settings tree and its node buttons
+        '
+        Me.NavigationTreeView.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.NavigationTreeView.HideSelection = False
+        Me.NavigationTreeView.Nodes.AddRange(New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode(Strings2.SETTINGS_Domain()), New System.Windows.Forms.TreeNode(Strings2.SETTINGS_Users()), New System.Windows.Forms.TreeNode(Strings2.SETTINGS_Permissions()), New System.Windows.Forms.TreeNode(Strings2.MappingsGroupName()), New System.Windows.Forms.TreeNode(Strings2.TemplateDirectoryGroupName()), New System.Windows.Forms.TreeNode(Strings2.SETTINGS_Bulk_Attribute_Change()), New System.Windows.Forms.TreeNode(Strings2.ListTemplateOptionsGroupName()), New System.Windows.Forms.TreeNode(Strings2.ColumnOptionsGroupName())})
+        Me.NodeButtonsPanel.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.NodeButtonsPanel.Height = 32
+        Me.AddNodeButton.Location = New System.Drawing.Point(4, 4)
+        Me.AddNodeButton.Size = New System.Drawing.Size(75, 23)
+        Me.AddNodeButton.Text = "AddNode"
+        Me.EditNodeButton.Location = New System.Drawing.Point(82, 4)
+        Me.EditNodeButton.Size = New System.Drawing.Size(75, 23)
+        Me.EditNodeButton.Text = "EditNode"
+        Me.DeleteNodeButton.Location = New System.Drawing.Point(160, 4)
+        Me.DeleteNodeButton.Size = New System.Drawing.Size(75, 23)
+        Me.DeleteNodeButton.Text = "DeleteNode"
+        Me.DeleteAllNodesButton.Location = New System.Drawing.Point(238, 4)
+        Me.DeleteAllNodesButton.Size = New System.Drawing.Size(75, 23)
+        Me.DeleteAllNodesButton.Text = "DeleteAllNodes"
+        Me.NodeButtonsPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.AddNodeButton, Me.EditNodeButton, Me.DeleteNodeButton, Me.DeleteAllNodesButton})
+        Me.MainSplitContainer.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.MainSplitContainer.SplitterDistance = 220
+        Me.MainSplitContainer.Panel1.Controls.Add(Me.NavigationTreeView)
+        Me.MainSplitContainer.Panel1.Controls.Add(Me.NodeButtonsPanel)
+        Me.SettingsTypeLabel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.SettingsTypeLabel.Height = 24
+        Me.SettingsTabControl.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.MainSplitContainer.Panel2.Controls.Add(Me.SettingsTabControl)
+        Me.MainSplitContainer.Panel2.Controls.Add(Me.SettingsTypeLabel)
+        '
+        ' the eleven pages, in the order ShowTabPage numbers them
+        '
+        Me.DomainTabPage.Text = "Domain"
+        Me.DomainTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.DomainTabPageRow.AutoSize = True
+        Me.RecordsGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.DomainTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.RecordsGrid, Me.DomainTabPageRow})
+        Me.UserTabPage.Text = "User"
+        Me.UserTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.UserTabPageRow.AutoSize = True
+        Me.EditableGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.UserTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.EditableGrid, Me.UserTabPageRow})
+        Me.DefaultTabPage.Text = "Default"
+        Me.DefaultTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.DefaultTabPageRow.AutoSize = True
+        Me.txtSourceValue.Width = 160
+        Me.txtTargetValue.Width = 160
+        Me.btnSaveEntry.AutoSize = True
+        Me.btnSaveEntry.Text = "btnSaveEntry"
+        Me.nameTextBox.Width = 160
+        Me.valueTextBox.Width = 160
+        Me.addUpdateButton.AutoSize = True
+        Me.addUpdateButton.Text = "addUpdateButton"
+        Me.removeButton.AutoSize = True
+        Me.removeButton.Text = "removeButton"
+        Me.clearButton.AutoSize = True
+        Me.clearButton.Text = "clearButton"
+        Me.DefaultTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.txtSourceValue, Me.txtTargetValue, Me.btnSaveEntry, Me.nameTextBox, Me.valueTextBox, Me.addUpdateButton, Me.removeButton, Me.clearButton})
+        Me.PropertiesGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.mappingGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ItemsGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.olvMapColumns.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SecondContentHostPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.mappingGrid.Visible = False
+        Me.ItemsGrid.Visible = False
+        Me.olvMapColumns.Visible = False
+        Me.SecondContentHostPanel.Visible = False
+        Me.DefaultTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.PropertiesGrid, Me.mappingGrid, Me.ItemsGrid, Me.olvMapColumns, Me.SecondContentHostPanel, Me.DefaultTabPageRow})
+        Me.MappingTabPage.Text = "Mapping"
+        Me.MappingTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.MappingTabPageRow.AutoSize = True
+        Me.MappingAddButton.AutoSize = True
+        Me.MappingAddButton.Text = "MappingAddButton"
+        Me.MappingRemoveButton.AutoSize = True
+        Me.MappingRemoveButton.Text = "MappingRemoveButton"
+        Me.btnEditEntry.AutoSize = True
+        Me.btnEditEntry.Text = "btnEditEntry"
+        Me.btnRemoveEntry.AutoSize = True
+        Me.btnRemoveEntry.Text = "btnRemoveEntry"
+        Me.MappingTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.MappingAddButton, Me.MappingRemoveButton, Me.btnEditEntry, Me.btnRemoveEntry})
+        Me.SettingsListView.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.listMappedColumns.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.listMappedColumns.Visible = False
+        Me.MappingTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.SettingsListView, Me.listMappedColumns, Me.MappingTabPageRow})
+        Me.BcsTabPage.Text = "Bcs"
+        Me.BcsTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.BcsTabPageRow.AutoSize = True
+        Me.ColumnNameTextBox.Width = 160
+        Me.ColumnValueTextBox.Width = 160
+        Me.AddColumnRowButton.AutoSize = True
+        Me.AddColumnRowButton.Text = "AddColumnRowButton"
+        Me.EditColumnRowButton.AutoSize = True
+        Me.EditColumnRowButton.Text = "EditColumnRowButton"
+        Me.DeleteColumnRowButton.AutoSize = True
+        Me.DeleteColumnRowButton.Text = "DeleteColumnRowButton"
+        Me.ImportColumnRowsButton.AutoSize = True
+        Me.ImportColumnRowsButton.Text = "ImportColumnRowsButton"
+        Me.ExportColumnRowsButton.AutoSize = True
+        Me.ExportColumnRowsButton.Text = "ExportColumnRowsButton"
+        Me.ClearColumnRowsButton.AutoSize = True
+        Me.ClearColumnRowsButton.Text = "ClearColumnRowsButton"
+        Me.BcsTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ColumnNameTextBox, Me.ColumnValueTextBox, Me.AddColumnRowButton, Me.EditColumnRowButton, Me.DeleteColumnRowButton, Me.ImportColumnRowsButton, Me.ExportColumnRowsButton, Me.ClearColumnRowsButton})
+        Me.ColumnRowsGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.BcsTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.ColumnRowsGrid, Me.BcsTabPageRow})
+        Me.SettingsTab.Text = "Settings"
+        Me.SettingsTabRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.SettingsTabRow.AutoSize = True
+        Me.MetadataListView.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.MetadataValuesLstVw.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.MetadataValuesLstVw.Visible = False
+        Me.SettingsTab.Controls.AddRange(New System.Windows.Forms.Control() {Me.MetadataListView, Me.MetadataValuesLstVw, Me.SettingsTabRow})
+        Me.ColumnStoreTabPage.Text = "ColumnStore"
+        Me.ColumnStoreTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ColumnStoreTabPageRow.AutoSize = True
+        Me.textBoxSharePointColumn.Width = 160
+        Me.textBoxMetadataColumnName.Width = 160
+        Me.ColumnStoreTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.textBoxSharePointColumn, Me.textBoxMetadataColumnName})
+        Me.sharePointColumnsTextBox.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.metadataColumnsTextBox.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.metadataColumnsTextBox.Visible = False
+        Me.sharePointColumnsTextBox.Multiline = True
+        Me.metadataColumnsTextBox.Multiline = True
+        Me.ColumnStoreTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.sharePointColumnsTextBox, Me.metadataColumnsTextBox, Me.ColumnStoreTabPageRow})
+        Me.BulkAttributeTabPage.Text = "BulkAttribute"
+        Me.BulkAttributeTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.BulkAttributeTabPageRow.AutoSize = True
+        Me.EditColumnOptionButton.AutoSize = True
+        Me.EditColumnOptionButton.Text = "EditColumnOptionButton"
+        Me.DeleteColumnOptionButton.AutoSize = True
+        Me.DeleteColumnOptionButton.Text = "DeleteColumnOptionButton"
+        Me.removeColumnOptionButton.AutoSize = True
+        Me.removeColumnOptionButton.Text = "removeColumnOptionButton"
+        Me.clearColumnOptionsButton.AutoSize = True
+        Me.clearColumnOptionsButton.Text = "clearColumnOptionsButton"
+        Me.BulkAttributeTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.EditColumnOptionButton, Me.DeleteColumnOptionButton, Me.removeColumnOptionButton, Me.clearColumnOptionsButton})
+        Me.UserMappingGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.BulkAttributeTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.UserMappingGrid, Me.BulkAttributeTabPageRow})
+        Me.ListTemplateTabPage.Text = "ListTemplate"
+        Me.ListTemplateTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ListTemplateTabPageRow.AutoSize = True
+        Me.AddTemplateButton.AutoSize = True
+        Me.AddTemplateButton.Text = "AddTemplateButton"
+        Me.EditTemplateButton.AutoSize = True
+        Me.EditTemplateButton.Text = "EditTemplateButton"
+        Me.DeleteTemplateButton.AutoSize = True
+        Me.DeleteTemplateButton.Text = "DeleteTemplateButton"
+        Me.saveListMappingButton.AutoSize = True
+        Me.saveListMappingButton.Text = "saveListMappingButton"
+        Me.removeListMappingButton.AutoSize = True
+        Me.removeListMappingButton.Text = "removeListMappingButton"
+        Me.clearListMappingsButton.AutoSize = True
+        Me.clearListMappingsButton.Text = "clearListMappingsButton"
+        Me.configureButton.AutoSize = True
+        Me.configureButton.Text = "configureButton"
+        Me.ListTemplateTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.AddTemplateButton, Me.EditTemplateButton, Me.DeleteTemplateButton, Me.saveListMappingButton, Me.removeListMappingButton, Me.clearListMappingsButton, Me.configureButton})
+        Me.TemplateGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.listMappingGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.listsListView.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.listMappingGrid.Visible = False
+        Me.listsListView.Visible = False
+        Me.ListTemplateTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.TemplateGrid, Me.listMappingGrid, Me.listsListView, Me.ListTemplateTabPageRow})
+        Me.SelectNodeTabPage.Text = "SelectNode"
+        Me.SelectNodeTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.SelectNodeTabPageRow.AutoSize = True
+        Me.OverviewListView.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SelectNodeTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.OverviewListView, Me.SelectNodeTabPageRow})
+        Me.PermissionTabPage.Text = "Permission"
+        Me.PermissionTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
+        Me.PermissionTabPageRow.AutoSize = True
+        Me.addButton2.AutoSize = True
+        Me.addButton2.Text = "addButton2"
+        Me.addButton3.AutoSize = True
+        Me.addButton3.Text = "addButton3"
+        Me.PermissionTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.addButton2, Me.addButton3})
+        Me.uwvView.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Lsview.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Lsview.Visible = False
+        Me.PermissionTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.uwvView, Me.Lsview, Me.PermissionTabPageRow})
+        Me.SettingsTabControl.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.DomainTabPage, Me.UserTabPage, Me.DefaultTabPage, Me.MappingTabPage, Me.BcsTabPage, Me.SettingsTab, Me.ColumnStoreTabPage, Me.BulkAttributeTabPage, Me.ListTemplateTabPage, Me.SelectNodeTabPage, Me.PermissionTabPage})
+        '
+        ' the lists' views
+        '
+        Me.listMappedColumns.View = System.Windows.Forms.View.Details
+        Me.listMappedColumns.FullRowSelect = True
+        Me.MetadataListView.View = System.Windows.Forms.View.Details
+        Me.MetadataListView.FullRowSelect = True
+        Me.SettingsListView.View = System.Windows.Forms.View.Details
+        Me.SettingsListView.FullRowSelect = True
+        Me.MetadataValuesLstVw.View = System.Windows.Forms.View.Details
+        Me.MetadataValuesLstVw.FullRowSelect = True
+        Me.OverviewListView.View = System.Windows.Forms.View.Details
+        Me.OverviewListView.FullRowSelect = True
+        Me.olvMapColumns.View = System.Windows.Forms.View.Details
+        Me.olvMapColumns.FullRowSelect = True
+        Me.listsListView.View = System.Windows.Forms.View.Details
+        Me.listsListView.FullRowSelect = True
+        '
+        ' MappingSettingsForm
+        '
+        Me.ClientSize = New System.Drawing.Size(900, 600)
+        Me.Controls.Add(Me.MainSplitContainer)
+        Me.Name = "MappingSettingsForm"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.SettingsTabControl.ResumeLayout(False)
+        Me.MainSplitContainer.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        '
+        ' the handlers the form's halves hold and no code joins
+        '
+        AddHandler Me.Load, AddressOf Me.OnFormLoad
+        AddHandler Me.FormClosing, AddressOf Me.SaveChangesOnClose
+        AddHandler Me.NavigationTreeView.AfterSelect, AddressOf Me.OnTreeNodeSelected
+        AddHandler Me.NavigationTreeView.BeforeSelect, AddressOf Me.SaveChangedMappings
+        AddHandler Me.processStatusUpdater.RunTask, AddressOf Me.HandleActionRequest
+        AddHandler Me.AddNodeButton.Click, AddressOf Me.OnAddItemClicked
+        AddHandler Me.EditNodeButton.Click, AddressOf Me.SaveSelectedNode
+        AddHandler Me.DeleteNodeButton.Click, AddressOf Me.OnDeleteNodeClick
+        AddHandler Me.btnSaveEntry.Click, AddressOf Me.OnSaveEntryClick
+        AddHandler Me.btnEditEntry.Click, AddressOf Me.OnEditClick
+        AddHandler Me.btnRemoveEntry.Click, AddressOf Me.OnResetClick
+        AddHandler Me.SettingsListView.MouseDoubleClick, AddressOf Me.OnGroupMouseClick
+        AddHandler Me.SettingsListView.KeyDown, AddressOf Me.OnKeyDown
+    End Sub
+
+End Class
+End Namespace
