@@ -102,3 +102,29 @@ namespace Pelvera.XPlica
         public static ColumnStoreManager GetProperColumnManager() { return CreateInstance(); }
     }
 }
+
+// The mapping templates under the names 039's publish wizard mapping templates page (ExportWizard.MappingTemplatesPage)
+// creates and saves its default templates by: the template of that name (saved or new), saved.
+namespace Pelvera.XPlica
+{
+    public partial class MappingSettings
+    {
+        public static MappingSettings GetDefaultMappingSettings(string templateName) { return CreateInstance(templateName, false); }
+        public void SaveMappingSettings() { Save(); }
+    }
+
+    public partial class UserMappingSettings
+    {
+        public static UserMappingSettings GetDefaultMappingSettings(string templateName, bool isUserFile, bool isDomainFile, bool isPermissionFile) { return CreateInstance(templateName, isUserFile, isDomainFile, isPermissionFile, false); }
+        public void SaveMappingSettings(bool isUserFile, bool isDomainFile, bool isPermissionFile) { Save(isUserFile, isDomainFile, isPermissionFile); }
+    }
+}
+
+// The task's name under the name 039's publish wizard item options page reads it by (its macro preview).
+namespace Pelvera.XPlica
+{
+    public partial class TaskBase
+    {
+        public string GetTaskName() { return TaskName; }
+    }
+}

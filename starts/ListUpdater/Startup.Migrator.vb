@@ -4,6 +4,9 @@
 '                                                    TaskWizardManager, whose LibraryTaskWizard picks its pages by the task
 '                                                    type: Default, BatchTask, any other = bulk); a name that no saved
 '                                                    task has opens the wizard for a new task
+'     ListUpdater.exe publish <task> <task type>     the publish wizard (039 TaskWizards.FileExportTask.ShowWizard →
+'                                                    TaskWizardForm, whose navigator App.ExportTasks.ExportTaskView walks
+'                                                    the ExportWizard pages); Finish saves the task
 ' A saved migrator task runs through 042 (AppTaskMonitor.exe).
 <Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("MigratorUI.Tests")>
 
@@ -11,13 +14,21 @@ Partial Module Startup
 
     ''' <summary>The migrator's verbs: True when the first argument names one (the rest is then its task and type).</summary>
     Friend Function IsMigratorVerb(ByVal arguments() As String) As Boolean
-        Return arguments.Length > 0 AndAlso String.Equals(arguments(0), "migrate", StringComparison.OrdinalIgnoreCase)
+        Return arguments.Length > 0 AndAlso (String.Equals(arguments(0), "migrate", StringComparison.OrdinalIgnoreCase) OrElse
+                                             String.Equals(arguments(0), "publish", StringComparison.OrdinalIgnoreCase))
     End Function
 
     ''' <summary>Opens what the migrator's verb names; False when the arguments name nothing or the wizard was not finished.</summary>
     Friend Function RunMigrator(ByVal arguments() As String) As Boolean
         If arguments.Length <> 3 Then Return False
+        If String.Equals(arguments(0), "publish", StringComparison.OrdinalIgnoreCase) Then Return ShowPublishWizard(arguments(1), arguments(2))
         Return ShowMigratorTaskWizard(arguments(1), arguments(2))
+    End Function
+
+    ''' <summary>Opens the publish wizard for the task; True when it was finished (the task saved).</summary>
+    Friend Function ShowPublishWizard(ByVal taskName As String, ByVal taskType As String) As Boolean
+        Dim task As New TaskWizards.FileExportTask With {.ApplicationPath = Application.StartupPath, .TaskName = taskName, .TaskType = taskType}
+        Return task.ShowWizard() = DialogResult.OK
     End Function
 
     ''' <summary>Opens the migrator's task wizard; True when it was finished (the task saved).</summary>

@@ -289,10 +289,6 @@ Namespace usynL
             Run(sender, key, args)
         End Sub
 
-        Public Sub ReportStatus(ByVal sender As Object, ByVal key As String, ByVal args As Object)
-            Run(sender, key, args)
-        End Sub
-
         Public Sub UpdateProcessStatus(ByVal statusText As String, ByVal percent As Integer)
             UpdateStatus(statusText, percent)
         End Sub

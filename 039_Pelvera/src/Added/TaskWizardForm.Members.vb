@@ -1,5 +1,7 @@
-' The publish wizard form's members that no file holds, written from TaskWizardForm itself: the Finish handler its
-' constructor adds, and the title of its help message.
+' The publish wizard form's members that no file holds, written from TaskWizardForm itself: the navigator it
+' declares and never creates (created on Load for the task its Context names: App\ExportTasks\ExportTaskView over the
+' task's settings, the form's page panel), the Finish handler its constructor adds (the task saved once the navigator
+' accepts the finish step), and the title of its help message.
 Namespace TaskWizards
 
 Partial Public Class TaskWizardForm
@@ -9,8 +11,19 @@ Partial Public Class TaskWizardForm
     ''' </summary>
     Private Sub FinishButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         If Navigator.Navigate(WizardNavigationTypes.Finish) Then
+            taskSettings.Save()
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The task the Context names (saved, or new of its type) is edited by the export task navigator in the page panel;
+    ''' the first page is shown.
+    ''' </summary>
+    Private Sub TaskWizardForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        taskSettings = Pelvera.XPlica.Exporting.Model.TaskSettings.CreateInstance(Context.TaskName, Context.TaskType)
+        Navigator = New App.ExportTasks.ExportTaskView(ContainerPanel, taskSettings)
+        Navigator.StartNavigation()
     End Sub
 
 End Class

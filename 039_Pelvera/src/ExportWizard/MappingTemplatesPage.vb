@@ -2,6 +2,10 @@ Imports System.IO
 Imports Pelvera.XPlica
 Imports Pelvera.XPlica.Exporting.Model
 Imports Pelvera.XPlica.UIManagement.Dialogs
+Imports SystemDateUpdateOptions = Pelvera.XPlica.SystemDateUpdateOptions
+Imports SystemUserUpdateOptions = Pelvera.XPlica.SystemUserUpdateOptions
+Imports ContentTypeOptions = Pelvera.XPlica.ContentTypeOptions
+Imports CheckInCommentOptions = Pelvera.XPlica.CheckInCommentOptions
 
 Namespace ExportWizard
 ''' <summary>
@@ -586,8 +590,10 @@ Public Class MappingTemplatesPage
         Dim selectedPermissionTemplate As String = PermissionMappingCombo.Text
 
 
+#If MAPPING_SETTINGS_FORM Then ' Waits for ActivityLogExport.MappingSettingsForm (out until TaskFolderService builds); define the constant then.
         Dim templateForm As New ActivityLogExport.MappingSettingsForm(True)
         templateForm.ShowDialog(Me)
+#End If
 
         ' The same dtf-then-fyd order as in Load. The editor may have added, renamed or deleted
         ' template files.

@@ -101,7 +101,10 @@ namespace Pelvera.XPlica
         Changeto = FromSharePoint,
         NotApply = DoNotImport,
         Prefixwith = 6,
-        Suffixwith = 7
+        Suffixwith = 7,
+        // The names that 039's publish wizard mapping templates page (ExportWizard.MappingTemplatesPage) uses for its default
+        // templates: aliases.
+        CreateNew = FromSharePoint
     }
 
     /// <summary>
@@ -182,7 +185,11 @@ namespace Pelvera.XPlica
         Changeto = Specified,
         UseCurrentSystemDateAndTime = CurrentDate,
         SystemDate = CurrentDate,
-        Prefixwith = 7
+        Prefixwith = 7,
+        // The names that 039's publish wizard mapping templates page (ExportWizard.MappingTemplatesPage) uses for its default
+        // templates: aliases.
+        BasedOnColumn = SharePointColumn,
+        DoNotModify = NotApplicable
     }
 
     /// <summary>
@@ -233,7 +240,11 @@ namespace Pelvera.XPlica
         Changeto = Specified,
         UseCurrentUserDetails = 7,
         SystemUser = 7,
-        Prefixwith = 8
+        Prefixwith = 8,
+        // The names that 039's publish wizard mapping templates page (ExportWizard.MappingTemplatesPage) uses for its default
+        // templates: aliases.
+        FixedValue = Specified,
+        DoNotModify = NotApplicable
     }
 
     /// <summary>
@@ -302,7 +313,10 @@ namespace Pelvera.XPlica
         AlternateValue = SpecificComment,
         Changeto = SpecificComment,
         Prefixwith = 5,
-        Suffixwith = Append
+        Suffixwith = Append,
+        // The names that 039's publish wizard mapping templates page (ExportWizard.MappingTemplatesPage) uses for its default
+        // templates: aliases.
+        FixedValue = SpecificComment
     }
 
     // Type of the Alternate value - File/Folder Created/Modified by/date

@@ -16,7 +16,7 @@ namespace Pelvera.XPlica
 {
     [Serializable]
     [XmlType("TaskBase")]
-    public class TaskBase
+    public partial class TaskBase
     {
         [XmlIgnore]
         private BaseActionType _actionType;

@@ -134,8 +134,10 @@ Partial Public Class ExportTaskView
                 iview = New SourceSitePage(viewName, _taskSettings)
             Case Strings2.MigrateMappingGridForm
                 iview = New DestinationSitePage(viewName, _taskSettings)
+#If SITE_SELECTION_PAGE Then ' Waits for ExportWizard\SiteSelectionPage (out: MetadataViewer.SharePointBrowserForm); define the constant once it builds.
             Case Strings2.MigrateOptionsForm
                 iview = New SiteSelectionPage(viewName, _taskSettings)
+#End If
             Case Strings2.ListSelectForm
                 iview = New ExportVersionPage(viewName, _taskSettings)
             Case Strings2.MigrateXPlica
@@ -164,8 +166,10 @@ Partial Public Class ExportTaskView
                 iview = New VersioningPage(viewName, _taskSettings)
             Case Strings2.MigrateUseConnectionSettingsForm
                 iview = New MigrationRulesPage(viewName, _taskSettings)
+#If TASK_RUN_VIEW Then ' Waits for ExportWizard\TaskRunView (out: ActivityLogExport.ActivityLogReport2); define the constant once it builds.
             Case Strings2.MigrateTaskRunForm
                 iview = New TaskRunView(viewName, _taskSettings)
+#End If
             Case Strings2.ExportToXmlSettings
                 iview = New AuthenticationSchedulePage(viewName, _taskSettings)
             Case Strings2.MigrateSharePointDBSourceForm

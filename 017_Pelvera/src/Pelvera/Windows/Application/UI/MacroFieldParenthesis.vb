@@ -28,6 +28,8 @@ Namespace Pelvera.Windows.Application.UI
         IncludeAllParentheses = FlowerBraces
         ' 039's column mapping editor (ActivityLogExport.MappingEditorForm) asks for the fields after its value: the braces style.
         RightSide = FlowerBraces
+        ' 039's publish wizard item options page gives its own delimiters ("%(" and ")"): no style of its own.
+        [Single] = None
     End Enum
 
     ''' <summary>The field delimiters the list exporter's folder page (015) gives the macro builder.</summary>
@@ -71,6 +73,8 @@ Namespace Pelvera.Windows.Application.UI
         IsLongProcess = CreateNewThreadEverytime
         ' 039's mapping templates window (MappingSettingsForm): a new thread for every process.
         OnlyForEveryProcessThread = CreateNewThreadEverytime
+        ' 039's publish wizard item options page (ItemOptionsPage): a new thread.
+        UsingThread = CreateNewThreadEverytime
         ' 039's item selection page (ItemsExportView): a new thread.
         BackgroundWorker = CreateNewThreadEverytime
         ' 027's SelectItemsDialog runs its listings on one (a new thread).

@@ -19,6 +19,10 @@ namespace Pelvera.XPlica.Exporting.Model
         // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
         None = DoNotExport,
         AllColumnsAndContentType = ExportAllUserDefined,
-        ChoosenColumnsAndContentType = ExportSelected
+        ChoosenColumnsAndContentType = ExportSelected,
+        // The names that 039's publish wizard pages (ExportWizard MappingTemplatesPage, UI.Export.IncludeMetaData) use.
+        AssociatedWithList = DoNotExport,
+        AvailableOnEveryList = ExportAllUserDefined,
+        ManuallySpecify = ExportSelected
     }
 }

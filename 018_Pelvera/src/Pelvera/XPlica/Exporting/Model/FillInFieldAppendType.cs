@@ -17,6 +17,10 @@ namespace Pelvera.XPlica.Exporting.Model
         // source's values added to the destination's.
         Overwrite = DoNotAddNewValues,
         Append = AlwaysAddNewValues,
-        Adjoin = AppendDestination
+        Adjoin = AppendDestination,
+        // The names that 039's publish wizard pages (ExportWizard MappingTemplatesPage, UI.Export.IncludeMetaData) use.
+        ReplaceContent = Overwrite,
+        AppendContentInNewLine = AppendDestination,
+        AppendContentInSameLine = AppendSource
     }
 }

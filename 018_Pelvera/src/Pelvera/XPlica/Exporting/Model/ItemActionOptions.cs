@@ -8,6 +8,9 @@ namespace Pelvera.XPlica.Exporting.Model
         Create = CreateNew,
         // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
         // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
-        Import = CreateNew
+        Import = CreateNew,
+        // The names that 039's publish wizard item options page (ExportWizard.ItemOptionsPage) uses.
+        CreateAsNew = CreateNew,
+        UpdateExisting = Update
     }
 }

@@ -41,7 +41,12 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's item selection page (ItemsExportView) uses.
             CreateVersion = CreateNewVersion,
             Replace = Overwrite,
-            Ignore = Skip
+            Ignore = Skip,
+            // The names that 039's publish wizard item options page (ExportWizard.ItemOptionsPage) uses.
+            AllowCreateAsNewItem = CreateNew,
+            UpdateExistingOnly = Overwrite,
+            CreateAsNewOnlyIfItemExistsInSource = CreateNewVersion,
+            DoNotOverrideExistingItem = Skip
         }
 
         public ItemOptions()

@@ -6,6 +6,9 @@ namespace Pelvera.XPlica.Exporting.Model
         MigrateFromSharePoint,
         // The names that 039's task wizard pages use.
         No = DoNotMigrate,
-        Yes = MigrateFromSharePoint
+        Yes = MigrateFromSharePoint,
+        // The names that 039's publish wizard item options page (ExportWizard.ItemOptionsPage) uses.
+        MigrateAttachmentsAsSeperateItems = MigrateFromSharePoint,
+        MigrateAttachmentPropertiesOnly = DoNotMigrate
     }
 }

@@ -9,6 +9,8 @@ namespace Pelvera.XPlica.Exporting.Model
         DatabaseColumnDefaultValue = UseDefaultTemplate,
         // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
         // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
-        CreateReferenceColumnTemplate = 3
+        CreateReferenceColumnTemplate = 3,
+        // The names that 039's publish wizard item options page (ExportWizard.ItemOptionsPage) uses.
+        XML = UseDefaultTemplate
     }
 }

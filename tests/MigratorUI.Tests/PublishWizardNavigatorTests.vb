@@ -1,0 +1,59 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Pelvera.XPlica.Exporting.Model
+
+' Job 2 of the migrator UI (039), the publish wizard, from the start (starts/ListUpdater, Startup.Migrator.vb) behind
+' its licence check (Startup.Run): "publish <task> <task type>" → TaskWizards.FileExportTask.ShowWizard → TaskWizardForm,
+' whose navigator App.ExportTasks.ExportTaskView walks the ExportWizard pages. The program data root is a folder of this
+' test's own.
+Public Class PublishWizardNavigatorTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "MigratorUI.Tests", Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", _folder)
+        Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", _folder)
+        Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
+        writer.ErrorLogPath = Path.GetTempPath()
+    End Sub
+
+    ' The wizard opens on the navigator's first page; Next shows the source site page. The test begins behind the site
+    ' sign-in (a connected site), on the naming and schedule page as the navigator activates it: the task is named there
+    ' and Finish saves it.
+    <Fact>
+    Public Sub PublishVerbWalksThePagesAndFinishSavesTheTask()
+        Dim pages As New List(Of String)
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
+                                   Try
+                                       Dim panel As Control = wizard.Controls.Find("ContainerPanel", True)(0)
+                                       pages.Add(panel.Controls(0).GetType().Name)
+                                       DirectCast(wizard.Controls.Find("NextButton", True)(0), Button).PerformClick()
+                                       pages.Add(panel.Controls.Cast(Of Control)().Single(Function(c) c.Visible).GetType().Name)
+                                       CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView(ExportWizard.Strings2.ExportToXmlSettings())
+                                       pages.Add(panel.Controls.Cast(Of Control)().Single(Function(c) c.Visible).GetType().Name)
+                                       wizard.Controls.Find(ExportWizard.Strings2.fto(), True)(0).Text = "PublishJob2"
+                                       DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
+                                   Finally
+                                       If wizard.DialogResult = DialogResult.None Then wizard.DialogResult = DialogResult.Abort
+                                   End Try
+                               End Sub
+        timer.Start()
+        Dim finished As Boolean = ListUpdater.Startup.Run({"publish", "PublishJob2", "Default"})
+        timer.Dispose()
+
+        Assert.Equal({"ExportViewDh", "SourceSitePage", "AuthenticationSchedulePage"}, pages)
+        Assert.True(finished)
+        Dim saved As TaskSettings = TaskSettings.GetTaskLevelSetting("PublishJob2", "Default")
+        Assert.Equal("PublishJob2", saved.TaskName)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
+        If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
+    End Sub
+
+End Class
