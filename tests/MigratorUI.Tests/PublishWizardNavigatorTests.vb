@@ -48,7 +48,44 @@ Public Class PublishWizardNavigatorTests
         Assert.Equal({"ExportViewDh", "SourceSitePage", "AuthenticationSchedulePage"}, pages)
         Assert.True(finished)
         Dim saved As TaskSettings = TaskSettings.GetTaskLevelSetting("PublishJob2", "Default")
+        Assert.True(File.Exists(saved.TaskSettingsFile))
         Assert.Equal("PublishJob2", saved.TaskName)
+    End Sub
+
+    ' Job 5 in the publish wizard: its mapping templates page creates the default column mapping template where the
+    ' templates are kept (part 035's template folder) and offers it; Next stores the chosen template in the task, which
+    ' Finish saves.
+    <Fact>
+    Public Sub MappingTemplatesPageOffersTheDefaultTemplateAndTheTaskKeepsIt()
+        Dim offered As New List(Of String)
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
+                                   Try
+                                       Dim navigator As Pelvera.Windows.Application.UI.INavigator = CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator)
+                                       navigator.ActivateView(ExportWizard.Strings2.MigrateSummaryForm())
+                                       Application.DoEvents()
+                                       Dim columns As ComboBox = DirectCast(wizard.Controls.Find(ExportWizard.Strings2.fzk(), True)(0), ComboBox)
+                                       offered.AddRange(columns.Items.Cast(Of Object)().Select(Function(item) item.ToString()))
+                                       DirectCast(wizard.Controls.Find("NextButton", True)(0), Button).PerformClick()
+                                       navigator.ActivateView(ExportWizard.Strings2.ExportToXmlSettings())
+                                       wizard.Controls.Find(ExportWizard.Strings2.fto(), True)(0).Text = "PublishJob5"
+                                       DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
+                                   Finally
+                                       If wizard.DialogResult = DialogResult.None Then wizard.DialogResult = DialogResult.Abort
+                                   End Try
+                               End Sub
+        timer.Start()
+        Dim finished As Boolean = ListUpdater.Startup.Run({"publish", "PublishJob5", "Default"})
+        timer.Dispose()
+
+        Assert.Contains(ExportWizard.Strings2.dcm(), offered)
+        Assert.True(Pelvera.XPlica.MappingSettings.Exists(ExportWizard.Strings2.dcm()))
+        Assert.True(finished)
+        Dim saved As TaskSettings = TaskSettings.GetTaskLevelSetting("PublishJob5", "Default")
+        Assert.True(File.Exists(saved.TaskSettingsFile))
+        Assert.Equal(ExportWizard.Strings2.dcm(), saved.Lookup.ColumnMappingTemplate)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -11,7 +11,8 @@ Partial Public Class TaskWizardForm
     ''' </summary>
     Private Sub FinishButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         If Navigator.Navigate(WizardNavigationTypes.Finish) Then
-            taskSettings.Save()
+            ' Saved with its schedule and filters, as the migrator's task wizard saves its task (LibraryTaskWizard).
+            taskSettings.Save(True, True, False)
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
