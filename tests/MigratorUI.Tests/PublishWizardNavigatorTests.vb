@@ -19,8 +19,8 @@ Public Class PublishWizardNavigatorTests
     End Sub
 
     ' The wizard opens on the navigator's first page; Next shows the source site page. The test begins behind the site
-    ' sign-in (a connected site), on the naming and schedule page as the navigator activates it: the task is named there
-    ' and Finish saves it.
+    ' sign-in (a connected site): each later page of the navigator's list opens as the navigator activates it (the site
+    ' selection page, which waits for its browser form, aside), the task is named on the last one and Finish saves it.
     <Fact>
     Public Sub PublishVerbWalksThePagesAndFinishSavesTheTask()
         Dim pages As New List(Of String)
@@ -30,11 +30,18 @@ Public Class PublishWizardNavigatorTests
                                    Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
                                    Try
                                        Dim panel As Control = wizard.Controls.Find("ContainerPanel", True)(0)
-                                       pages.Add(panel.Controls(0).GetType().Name)
+                                       Dim shownPage As Func(Of String) = Function() panel.Controls.Cast(Of Control)().Single(Function(c) c.Visible).GetType().Name
+                                       pages.Add(shownPage())
                                        DirectCast(wizard.Controls.Find("NextButton", True)(0), Button).PerformClick()
-                                       pages.Add(panel.Controls.Cast(Of Control)().Single(Function(c) c.Visible).GetType().Name)
-                                       CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView(ExportWizard.Strings2.ExportToXmlSettings())
-                                       pages.Add(panel.Controls.Cast(Of Control)().Single(Function(c) c.Visible).GetType().Name)
+                                       pages.Add(shownPage())
+                                       Dim navigator As Pelvera.Windows.Application.UI.INavigator = CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator)
+                                       For Each key As String In {ExportWizard.Strings2.MigrateMappingGridForm(), ExportWizard.Strings2.MigrateSharePointDBSourceForm(), ExportWizard.Strings2.ListSelectForm(),
+                                                                  ExportWizard.Strings2.MigrateSharePointOnlineSourceForm(), ExportWizard.Strings2.MigrateSummaryForm(), ExportWizard.Strings2.MigrateTestConnectionDBSources(),
+                                                                  ExportWizard.Strings2.MigrateXPlica(), ExportWizard.Strings2.MigrateOnlineManagement(), ExportWizard.Strings2.MigrateXPlicaSearchSettings(),
+                                                                  ExportWizard.Strings2.MigrateImportSettingsForm(), ExportWizard.Strings2.MigrateUseConnectionSettingsForm(), ExportWizard.Strings2.ExportToXmlSettings()}
+                                           navigator.ActivateView(key)
+                                           pages.Add(shownPage())
+                                       Next
                                        wizard.Controls.Find(ExportWizard.Strings2.fto(), True)(0).Text = "PublishJob2"
                                        DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
                                    Finally
@@ -45,7 +52,9 @@ Public Class PublishWizardNavigatorTests
         Dim finished As Boolean = ListUpdater.Startup.Run({"publish", "PublishJob2", "Default"})
         timer.Dispose()
 
-        Assert.Equal({"ExportViewDh", "SourceSitePage", "AuthenticationSchedulePage"}, pages)
+        Assert.Equal({"ExportViewDh", "SourceSitePage", "DestinationSitePage", "SharePointOptionsPage", "ExportVersionPage", "SharePointColumnsPage",
+                      "MappingTemplatesPage", "MetadataLookupPage", "SharePointViewsPage", "PermissionsPage", "ExportViewBmpzuz", "ItemOptionsPage",
+                      "MigrationRulesPage", "AuthenticationSchedulePage"}, pages)
         Assert.True(finished)
         Dim saved As TaskSettings = TaskSettings.GetTaskLevelSetting("PublishJob2", "Default")
         Assert.True(File.Exists(saved.TaskSettingsFile))

@@ -2274,7 +2274,7 @@ Namespace ExportWizard
             Return NameOf([GetFileDefaultRadioText])
         End Function
         Public Shared Function [GetFileDialogFilter]() As String
-            Return NameOf([GetFileDialogFilter])
+            Return NameOf([GetFileDialogFilter]) & "|*.*"
         End Function
         Public Shared Function [GetFileDialogTitle]() As String
             Return NameOf([GetFileDialogTitle])
