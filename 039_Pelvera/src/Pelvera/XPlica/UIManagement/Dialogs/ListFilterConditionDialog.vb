@@ -1063,17 +1063,4 @@ Public Class ListFilterConditionDialog
     End Sub
 
 End Class
-''' <summary>
-''' References to one row's controls. Count is the row's 1-based position, set on commit and after a
-''' removal; rows added on OK keep 0.
-''' </summary>
-Public Class ListFilterInfo
-    Public Property PropertyValue As ComboBox
-    Public Property OperatorValue As ComboBox
-    Public Property ConnectorValue As ComboBox
-    Public Property ConstantValue As TextBox
-    Public Property UpdaterValue As Button
-    Public Property Count As Integer
-    Public Property ListType As ComboBox
-End Class
 End Namespace

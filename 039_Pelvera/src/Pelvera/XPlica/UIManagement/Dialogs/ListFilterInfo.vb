@@ -4,6 +4,8 @@ Namespace Pelvera.XPlica.UIManagement.Dialogs
     ''' <summary>
     ''' Holds references to the controls that make up one list-filter row so they can be read back
     ''' together. It neither creates nor disposes these controls.
+    ''' References to one row's controls. Count is the row's 1-based position, set on commit and after a
+    ''' removal; rows added on OK keep 0.
     ''' </summary>
     Public Class ListFilterInfo
         Private _propertyValue As ComboBox
