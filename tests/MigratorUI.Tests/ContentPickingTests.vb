@@ -76,45 +76,59 @@ Public Class ContentPickingTests
         Return texts
     End Function
 
-    ' The items page's link opens the selection dialog on the task's two webs: its source tree shows the source site
-    ' and its library, its destination tree the destination site's; OK closes it and the page keeps the task's items.
-    <Fact>
-    Public Sub ItemsPageLinkShowsTheSourceAndDestinationSitesContent()
-        Dim sourceNodes As New List(Of String)
-        Dim destinationNodes As New List(Of String)
-        Dim dialogResult As DialogResult = DialogResult.None
-        Dim failure As Exception = Nothing
+    ' What the user saw in the item selection dialog.
+    Private ReadOnly _sourceNodes As New List(Of String)
+    Private ReadOnly _destinationNodes As New List(Of String)
+    Private _dialogResult As DialogResult = DialogResult.None
+    Private _failure As Exception
 
+    ''' <summary>
+    ''' Works the modal item selection dialog once it is open (from a timer of the same message loop): Shown loads the
+    ''' source tree, then the destination tree, each under a status dialog; then the user opens each site's node, and OK.
+    ''' </summary>
+    Private Function SelectionDialogUser() As Timer
         Dim dialogTimer As New Timer With {.Interval = 200}
         Dim until As DateTime = DateTime.Now.AddSeconds(60)
         AddHandler dialogTimer.Tick, Sub()
                                          Dim dialog As Pelvera.XPlica.UIManagement.Dialogs.SelectItemsDialog = Application.OpenForms.OfType(Of Pelvera.XPlica.UIManagement.Dialogs.SelectItemsDialog)().FirstOrDefault()
                                          ' A dialog that never gets ready is closed, so that the test ends (and fails).
                                          If dialog IsNot Nothing AndAlso DateTime.Now > until Then dialog.DialogResult = DialogResult.Cancel
-                                         ' Shown loads the source tree, then the destination tree, each under a status dialog: the
-                                         ' user works the dialog once both are done.
                                          If dialog Is Nothing OrElse CType(dialog.Controls.Find("DestinationTreeView", True)(0), TreeView).Nodes.Count = 0 OrElse Application.OpenForms.Count > 2 Then Return
                                          dialogTimer.Stop()
                                          Try
                                              Dim sourceTree As TreeView = CType(dialog.Controls.Find("SourceTreeView", True)(0), TreeView)
                                              Dim destinationTree As TreeView = CType(dialog.Controls.Find("DestinationTreeView", True)(0), TreeView)
-                                             ' The user opens each site's node.
                                              For Each tree As TreeView In New TreeView() {sourceTree, destinationTree}
                                                  tree.Nodes(0).Collapse()
                                                  tree.Nodes(0).Expand()
                                              Next
                                              WaitFor(Function() NodeTexts(sourceTree.Nodes).Contains("Contracts") AndAlso NodeTexts(destinationTree.Nodes).Contains("Archive"))
-                                             sourceNodes.AddRange(NodeTexts(sourceTree.Nodes))
-                                             destinationNodes.AddRange(NodeTexts(destinationTree.Nodes))
+                                             _sourceNodes.AddRange(NodeTexts(sourceTree.Nodes))
+                                             _destinationNodes.AddRange(NodeTexts(destinationTree.Nodes))
                                              DirectCast(dialog.Controls.Find("OK_Button", True)(0), Button).PerformClick()
-                                             dialogResult = dialog.DialogResult
+                                             _dialogResult = dialog.DialogResult
                                          Catch ex As Exception
-                                             failure = ex
+                                             _failure = ex
                                          Finally
                                              If dialog.Visible Then dialog.DialogResult = DialogResult.Cancel
                                          End Try
                                      End Sub
+        Return dialogTimer
+    End Function
 
+    Private Sub AssertBothSitesContentShownAndAccepted()
+        Assert.Null(_failure)
+        Assert.Contains("Contracts", _sourceNodes)
+        Assert.DoesNotContain("Archive", _sourceNodes)
+        Assert.Contains("Archive", _destinationNodes)
+        Assert.Equal(DialogResult.OK, _dialogResult)
+    End Sub
+
+    ' The items page's link opens the selection dialog on the task's two webs: its source tree shows the source site
+    ' and its library, its destination tree the destination site's; OK closes it.
+    <Fact>
+    Public Sub ItemsPageLinkShowsTheSourceAndDestinationSitesContent()
+        Dim dialogTimer As Timer = SelectionDialogUser()
         Dim wizardTimer As New Timer With {.Interval = 200}
         AddHandler wizardTimer.Tick, Sub()
                                          wizardTimer.Stop()
@@ -131,7 +145,7 @@ Public Class ContentPickingTests
                                              dialogTimer.Start()
                                              GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(link.Links(0))})
                                          Catch ex As Exception
-                                             failure = If(failure, ex)
+                                             _failure = If(_failure, ex)
                                          Finally
                                              wizard.DialogResult = DialogResult.Abort
                                          End Try
@@ -141,11 +155,29 @@ Public Class ContentPickingTests
         wizardTimer.Dispose()
         dialogTimer.Dispose()
 
-        Assert.Null(failure)
-        Assert.Contains("Contracts", sourceNodes)
-        Assert.DoesNotContain("Archive", sourceNodes)
-        Assert.Contains("Archive", destinationNodes)
-        Assert.Equal(DialogResult.OK, dialogResult)
+        AssertBothSitesContentShownAndAccepted()
+    End Sub
+
+    ' The publish wizard's content page (its navigator, App/ExportTasks ExportTaskView, is not built) opens the same
+    ' dialog on its host's webs from its Configure button.
+    <Fact>
+    Public Sub PublishContentPageConfigureOpensTheSelectionDialogOnTheHostsWebs()
+        Dim settings As New Pelvera.XPlica.Exporting.Model.TaskSettings()
+        settings.SourceSite.URL = _sourceUrl
+        settings.DestinationSite.URL = _destinationUrl
+        Dim host As New ExportWizardTests.ExportTaskHost(settings) With {.SourceWeb = ConnectWeb(_sourceUrl), .DestinationWeb = ConnectWeb(_destinationUrl)}
+        Dim dialogTimer As Timer = SelectionDialogUser()
+        Using owner As New Form(), page As New ExportWizard.SiteSelectionPage("Content", settings)
+            owner.Controls.Add(page)
+            owner.Show()
+            page.Navigator = host
+            page.Load()
+            dialogTimer.Start()
+            page.ConfigureButton.PerformClick()
+        End Using
+        dialogTimer.Dispose()
+
+        AssertBothSitesContentShownAndAccepted()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
