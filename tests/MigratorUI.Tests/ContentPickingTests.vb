@@ -158,23 +158,34 @@ Public Class ContentPickingTests
         AssertBothSitesContentShownAndAccepted()
     End Sub
 
-    ' The publish wizard's content page (its navigator, App/ExportTasks ExportTaskView, is not built) opens the same
-    ' dialog on its host's webs from its Configure button.
+    ' Job 5 in the publish wizard ("publish <task> <type>" → TaskWizardForm, navigator App/ExportTasks ExportTaskView): its
+    ' content page (ExportWizard.SiteSelectionPage) opens the same dialog on the navigator's webs from its Configure button.
     <Fact>
-    Public Sub PublishContentPageConfigureOpensTheSelectionDialogOnTheHostsWebs()
-        Dim settings As New Pelvera.XPlica.Exporting.Model.TaskSettings()
-        settings.SourceSite.URL = _sourceUrl
-        settings.DestinationSite.URL = _destinationUrl
-        Dim host As New ExportWizardTests.ExportTaskHost(settings) With {.SourceWeb = ConnectWeb(_sourceUrl), .DestinationWeb = ConnectWeb(_destinationUrl)}
+    Public Sub PublishContentPageConfigureOpensTheSelectionDialogOnTheTasksWebs()
         Dim dialogTimer As Timer = SelectionDialogUser()
-        Using owner As New Form(), page As New ExportWizard.SiteSelectionPage("Content", settings)
-            owner.Controls.Add(page)
-            owner.Show()
-            page.Navigator = host
-            page.Load()
-            dialogTimer.Start()
-            page.ConfigureButton.PerformClick()
-        End Using
+        Dim wizardTimer As New Timer With {.Interval = 200}
+        AddHandler wizardTimer.Tick, Sub()
+                                         wizardTimer.Stop()
+                                         Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
+                                         Try
+                                             Dim navigator As App.ExportTasks.ExportTaskView = CType(wizard.Navigator, App.ExportTasks.ExportTaskView)
+                                             navigator.TaskSettings.SourceSite.URL = _sourceUrl
+                                             navigator.TaskSettings.DestinationSite.URL = _destinationUrl
+                                             navigator.SourceWeb = ConnectWeb(_sourceUrl)
+                                             navigator.DestinationWeb = ConnectWeb(_destinationUrl)
+                                             CType(navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView(ExportWizard.Strings2.MigrateOptionsForm())
+                                             Dim page As ExportWizard.SiteSelectionPage = wizard.Controls.Find("ContainerPanel", True)(0).Controls.OfType(Of ExportWizard.SiteSelectionPage)().Single()
+                                             dialogTimer.Start()
+                                             page.ConfigureButton.PerformClick()
+                                         Catch ex As Exception
+                                             _failure = If(_failure, ex)
+                                         Finally
+                                             wizard.DialogResult = DialogResult.Abort
+                                         End Try
+                                     End Sub
+        wizardTimer.Start()
+        ListUpdater.Startup.Run({"publish", "PickJob5", "Default"})
+        wizardTimer.Dispose()
         dialogTimer.Dispose()
 
         AssertBothSitesContentShownAndAccepted()

@@ -134,10 +134,8 @@ Partial Public Class ExportTaskView
                 iview = New SourceSitePage(viewName, _taskSettings)
             Case Strings2.MigrateMappingGridForm
                 iview = New DestinationSitePage(viewName, _taskSettings)
-#If SITE_SELECTION_PAGE Then ' Waits for ExportWizard\SiteSelectionPage (out: MetadataViewer.SharePointBrowserForm); define the constant once it builds.
             Case Strings2.MigrateOptionsForm
                 iview = New SiteSelectionPage(viewName, _taskSettings)
-#End If
             Case Strings2.ListSelectForm
                 iview = New ExportVersionPage(viewName, _taskSettings)
             Case Strings2.MigrateXPlica
