@@ -8,11 +8,6 @@ Namespace usynL
 
     Partial Public Class ProgressReporter
 
-        ''' <summary>Runs the page's request (its key) under the status dialog; StatusChanged does the work.</summary>
-        Public Sub StartProcess(ByVal sender As Object, ByVal key As String, ByVal args As Object)
-            Run(sender, key, args)
-        End Sub
-
         Public Sub SetStatusText(ByVal statusText As String)
             UpdateStatus(statusText)
         End Sub
