@@ -72,6 +72,25 @@ Public Class ActivityReportsTests
         Assert.Equal("NoDataMessage", summaryFirstCell)
     End Sub
 
+    ' Job 4, the report pages' toolbars: on the resolution tip page the tip button shows and hides the tip browser (the
+    ' handler the report wires to it, ActivityLogReport2.7.vb ToggleDetailPanel).
+    <Fact>
+    Public Sub ResolutionTipButtonShowsAndHidesTheTipBrowser()
+        Dim report As New ActivityLogExport.ActivityLogReport2("PublishLog", "Default")
+        Dim tipPage As GridControls.ToolbarGridPage = report.TaskActivityPages.OfType(Of GridControls.ToolbarGridPage)().Single(Function(p) p.PageViewName = "ResolutionTip")
+        Using host As New Form()
+            host.Controls.Add(tipPage)
+            host.Show()
+            Dim tipButton As ToolStripButton = CType(tipPage.ShowResolutionTipControl, ToolStripButton)
+            Dim tipBrowser As WebBrowser = CType(tipPage.ResolutionTipBrowserControl, WebBrowser)
+
+            tipButton.Checked = True
+            Assert.True(tipBrowser.Visible)
+            tipButton.Checked = False
+            Assert.False(tipBrowser.Visible)
+        End Using
+    End Sub
+
     Private Shared Iterator Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Yield parent
         For Each child As Control In parent.Controls
