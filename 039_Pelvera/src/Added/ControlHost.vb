@@ -11,7 +11,7 @@ Namespace ControlHost
     ''' <summary>The one stored-profile store, AppHost.CredentialStore, under the name these pages call.</summary>
     Public NotInheritable Class CredentialStore : Inherits AppHost.CredentialStore : End Class
 
-    Public NotInheritable Class CredentialParser
+    Partial Public NotInheritable Class CredentialParser
 
         Private Sub New()
         End Sub

@@ -27,7 +27,7 @@ End Namespace
 Namespace ReferenceSelection
 
     ''' <summary>The request parity the site pages open their connection with.</summary>
-    Public NotInheritable Class ContextFactory
+    Partial Public NotInheritable Class ContextFactory
 
         Private Sub New()
         End Sub

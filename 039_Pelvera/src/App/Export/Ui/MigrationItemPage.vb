@@ -355,9 +355,10 @@ Partial Friend Class MigrationItemPage
 
         Try
             objFrmUpdateItem = New ReferenceSelection.ReferenceSettingsDialog(taskSettings)
-            ' This uses the list mode captured in Load, so Load must run before the button is
-            ' used.
-            objFrmUpdateItem.ResultSource = isMultipleLists
+            ' The dialog's version takes the site it reads a list's fields from here, which its load opens anew
+            ' each time (ReferenceSettingsDialog.LoadListFields); the page's version handed its list mode
+            ' (isMultipleLists), which the dialog does not read.
+            objFrmUpdateItem.ResultSource = Nothing
             objFrmUpdateItem.ShowDialog()
 
         Catch ex As Exception

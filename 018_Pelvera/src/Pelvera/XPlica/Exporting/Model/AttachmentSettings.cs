@@ -3,7 +3,7 @@ using System.Xml.Serialization;
 namespace Pelvera.XPlica.Exporting.Model
 {
     [XmlType("AttachmentSettings", Namespace = "http://schemas.pelvera.com/xplica2010/attachmentsettings/")]
-    public class AttachmentSettings
+    public partial class AttachmentSettings
     {
 
         /// <summary>
@@ -20,7 +20,11 @@ namespace Pelvera.XPlica.Exporting.Model
         public enum AttachmentsMigrationOrder
         {
             SharePoint,
-            MetadataFile
+            MetadataFile,
+            // The orders that 039's migration item page (App\Export\Ui\MigrationItemPage) offers for the attachments
+            // a metadata file links: values of their own that no setting of this engine reads.
+            OldestFile,
+            LatestFile
         }
     }
 

@@ -11,6 +11,8 @@ namespace Pelvera.XPlica.Exporting.Model
         Import = CreateNew,
         // The names that 039's publish wizard item options page (ExportWizard.ItemOptionsPage) uses.
         CreateAsNew = CreateNew,
-        UpdateExisting = Update
+        UpdateExisting = Update,
+        // The name that 039's migration item page (App\Export\Ui\MigrationItemPage) uses for its update radio.
+        UpdateInDifferentLocation = Update
     }
 }

@@ -3,7 +3,7 @@ using System.Xml.Serialization;
 namespace Pelvera.XPlica.Exporting.Model
 {
     [XmlType("FileOptions", Namespace = "http://schemas.pelvera.com/xplica2010/itemoptions/")]
-    public class ItemOptions
+    public partial class ItemOptions
     {
         /// <summary>
         /// Existing items get a new version unless a saved file says otherwise.
@@ -46,7 +46,11 @@ namespace Pelvera.XPlica.Exporting.Model
             AllowCreateAsNewItem = CreateNew,
             UpdateExistingOnly = Overwrite,
             CreateAsNewOnlyIfItemExistsInSource = CreateNewVersion,
-            DoNotOverrideExistingItem = Skip
+            DoNotOverrideExistingItem = Skip,
+            // The names that 039's migration item page (App\Export\Ui\MigrationItemPage) uses: replace everything, or
+            // update the item (a new version) keeping its read-only fields.
+            OverrideEverything = Overwrite,
+            DontOverwriteReadOnlyField = CreateNewVersion
         }
 
         public ItemOptions()

@@ -9,6 +9,13 @@ namespace Pelvera.XPlica.Exporting.Model
         Yes = MigrateFromSharePoint,
         // The names that 039's publish wizard item options page (ExportWizard.ItemOptionsPage) uses.
         MigrateAttachmentsAsSeperateItems = MigrateFromSharePoint,
-        MigrateAttachmentPropertiesOnly = DoNotMigrate
+        MigrateAttachmentPropertiesOnly = DoNotMigrate,
+        // The names that 039's migration item page (App\Export\Ui\MigrationItemPage) uses: skip, or take them from
+        // SharePoint; its two choices that read them from the metadata file (a column of file names, or linked files)
+        // are values of their own that no setting of this engine reads.
+        NoAttachments = DoNotMigrate,
+        LatestVersion = MigrateFromSharePoint,
+        NewFile = 2,
+        CreateNewVersion = 3
     }
 }

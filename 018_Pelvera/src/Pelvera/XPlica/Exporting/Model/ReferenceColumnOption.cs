@@ -11,6 +11,10 @@ namespace Pelvera.XPlica.Exporting.Model
         // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
         CreateReferenceColumnTemplate = 3,
         // The names that 039's publish wizard item options page (ExportWizard.ItemOptionsPage) uses.
-        XML = UseDefaultTemplate
+        XML = UseDefaultTemplate,
+        // The names that 039's reference settings dialog (ReferenceSelection\ReferenceSettingsDialog) uses.
+        Common = UseCommonReference,
+        Individual = UseSpecificReference,
+        Template = UseDefaultTemplate
     }
 }

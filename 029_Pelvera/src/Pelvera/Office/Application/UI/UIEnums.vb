@@ -24,6 +24,8 @@ Namespace Pelvera.Office.Application.UI
         FlowerBraces = 3
         ' The name that 039's check-in options page (App/Export/Ui) asks for: the first style.
         http = DollarAndParenthesis
+        ' and its migration item page (App/Export/Ui/MigrationItemPage) the same style so.
+        Parentheses = DollarAndParenthesis
     End Enum
 
 End Namespace

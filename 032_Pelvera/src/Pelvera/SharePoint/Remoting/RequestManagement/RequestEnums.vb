@@ -189,6 +189,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ' The list updater UI's names of a list (other versions').
         SharePointList = List
         ListObject = List
+        ' 039's reference dialogs (ReferenceSelection): a list (WSSListType), and a list read through its form
+        ' (MOSSListType), a kind of its own that no request of this version returns.
+        WSSListType = List
+        Form
+        MOSSListType = Form
     End Enum
 
     Public Enum RequestType
