@@ -114,6 +114,8 @@ Public Class TaskActivityViewerTests
                 Sub()
                     If Not window.Visible OrElse statistics IsNot Nothing Then Return
                     ticks += 1
+                    ' A page that never loads (its progress dialog stays): the window closes, so the test fails instead of waiting.
+                    If ticks > 60 Then window.DialogResult = DialogResult.Abort : Return
                     If ticks = 1 Then
                         ' No window manager under Xvfb: the window's activation (which loads its first page) is raised here.
                         GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, New Object() {EventArgs.Empty})
@@ -140,6 +142,68 @@ Public Class TaskActivityViewerTests
         ' Save writes the task result sheet (the run leaves no task-result XML: its fetch error row).
         Assert.Equal({"SheetName"}, Pelvera.Windows.Application.Data.OpenXmlManager.Getsheets(workbook).ToArray())
     End Sub
+
+    ''' <summary>
+    ''' The detailed page lists the run's activity log by the kind of each row's result, as the runner writes it (a
+    ''' negative result an error, the warning and skipped results, else success); its Errors button leaves the errors
+    ''' out. The log is written in the runner's layout (TaskRunner.TrackProcess) with its cells in double quotes.
+    ''' </summary>
+    <Fact>
+    Public Sub DetailedPageListsTheLogByResultAndItsErrorsButtonLeavesErrorsOut()
+        Dim logFolder As String = Path.Combine(_root, "run") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(logFolder)
+        Dim quoted = Function(values As Object()) String.Join(",", values.Select(Function(value) """" & Convert.ToString(value, Globalization.CultureInfo.InvariantCulture) & """"))
+        Dim entry = Function(file As String, result As Integer) quoted({"2024-01-02 10:00:00", 1, "C:\share\" & file, _siteUrl & "/Shared Documents/" & file, "", 1.5, result, "", "Status", "", ""})
+        System.IO.File.WriteAllLines(logFolder & "TaskActivity.jet", {
+            quoted({"LoggingTime", "SN", "SourcePath", "DestinationPath", "Version", "Size", "Result", "Remarks", "Status", "Info"}),
+            entry("done.txt", 0), entry("failed.txt", -12), entry("warned.txt", CInt(ActivityResult.Warning)), entry("skipped.txt", CInt(ActionResult.MetadataImportSkipped))}, Text.Encoding.Unicode)
+
+        Dim run As New ActivityExport.ActivityLogItem(TaskName, TaskTypeValue.DocumentMigration, "10:00", "10:01", "0:01", String.Empty, logFolder)
+        Dim viewer As New Pelvera.Dockit.UIManagement.TaskActivityViewer(TaskName, TaskTypeValue.DocumentMigration)
+        Dim allRows As List(Of String) = Nothing
+        Dim withoutErrors As List(Of String) = Nothing
+        Dim ticks As Integer = 0
+        Using window As New CredentialDialogs.TaskActivityForm(run, viewer), timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick,
+                Sub()
+                    If Not window.Visible OrElse withoutErrors IsNot Nothing Then Return
+                    ticks += 1
+                    ' A page that never loads (its progress dialog stays): the window closes, so the test fails instead of waiting.
+                    If ticks > 60 Then window.DialogResult = DialogResult.Abort : Return
+                    If ticks = 1 Then
+                        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, New Object() {EventArgs.Empty})
+                        Return
+                    End If
+                    If Application.OpenForms.Cast(Of Form)().Any(Function(open) open.GetType().Name = "ProcessStatusDialog") Then Return
+                    Dim pages As TabControl = CType(window.Controls.Find("TaskActivityPageContainer", True)(0), TabControl)
+                    If ticks = 2 Then
+                        ' The detailed page loads when its tab is chosen.
+                        pages.SelectedIndex = 2
+                        Return
+                    End If
+                    Dim rows As List(Of String) = RowTexts(AllGrids(pages.SelectedTab).First())
+                    If allRows Is Nothing Then
+                        If rows.Count = 0 AndAlso ticks < 25 Then Return
+                        allRows = rows
+                        AllControls(pages.SelectedTab).OfType(Of ToolStrip)().First().Items.OfType(Of ToolStripButton)().First().PerformClick()
+                        Return
+                    End If
+                    withoutErrors = rows
+                    window.DialogResult = DialogResult.Cancel
+                End Sub
+            timer.Start()
+            window.ShowDialog()
+        End Using
+
+        Assert.Equal(4, allRows.Count)
+        Assert.Equal(3, withoutErrors.Count)
+        Assert.DoesNotContain(withoutErrors, Function(row) row.Contains("failed.txt"))
+        Assert.Contains(withoutErrors, Function(row) row.Contains("skipped.txt"))
+    End Sub
+
+    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(AllControls(child)))
+    End Function
 
     Private Shared Function AllGrids(ByVal parent As Control) As IEnumerable(Of DataGridView)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) If(TypeOf child Is DataGridView, {CType(child, DataGridView)}, AllGrids(child)))
