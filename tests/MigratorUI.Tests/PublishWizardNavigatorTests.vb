@@ -61,6 +61,38 @@ Public Class PublishWizardNavigatorTests
         Assert.Equal("PublishJob2", saved.TaskName)
     End Sub
 
+    ' A saved task reopened by name: the wizard edits the saved settings (the mapping templates page shows the task's
+    ' saved column template, not the default a new task gets) and Finish saves them again under that name.
+    <Fact>
+    Public Sub PublishVerbReopensASavedTaskByName()
+        Dim created As TaskSettings = TaskSettings.CreateInstance("PublishSaved", "Default")
+        created.Lookup.ColumnMappingTemplate = ExportWizard.Strings2.dcn()
+        created.Save(True, True, False)
+        Dim shownTemplate As Object = Nothing
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
+                                   Try
+                                       Dim navigator As Pelvera.Windows.Application.UI.INavigator = CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator)
+                                       navigator.ActivateView(ExportWizard.Strings2.MigrateSummaryForm())
+                                       Application.DoEvents()
+                                       shownTemplate = DirectCast(wizard.Controls.Find(ExportWizard.Strings2.fzk(), True)(0), ComboBox).SelectedItem
+                                       navigator.ActivateView(ExportWizard.Strings2.ExportToXmlSettings())
+                                       DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
+                                   Finally
+                                       If wizard.DialogResult = DialogResult.None Then wizard.DialogResult = DialogResult.Abort
+                                   End Try
+                               End Sub
+        timer.Start()
+        Dim finished As Boolean = ListUpdater.Startup.Run({"publish", "PublishSaved", "Default"})
+        timer.Dispose()
+
+        Assert.Equal(ExportWizard.Strings2.dcn(), shownTemplate)
+        Assert.True(finished)
+        Assert.Equal(ExportWizard.Strings2.dcn(), TaskSettings.GetTaskLevelSetting("PublishSaved", "Default").Lookup.ColumnMappingTemplate)
+    End Sub
+
     ' Job 5 in the publish wizard: its mapping templates page creates the default column mapping template where the
     ' templates are kept (part 035's template folder) and offers it; Next stores the chosen template in the task, which
     ' Finish saves.
