@@ -297,10 +297,6 @@ Namespace usynL
             ProgressMarquee = busy
         End Sub
 
-        Public Sub SetProgressVisible(ByVal visible As Boolean)
-            ProgressVisible = visible
-        End Sub
-
     End Class
 
 End Namespace

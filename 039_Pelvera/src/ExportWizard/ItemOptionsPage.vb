@@ -378,10 +378,8 @@ Partial Friend Class ItemOptionsPage
         Dim currentTemplate As String = Me.ReferenceTemplateComboBox.Text
         ' The dialog result is ignored, and the template list is reloaded whether the dialog was
         ' accepted or cancelled.
-#If MAPPING_SETTINGS_FORM Then ' Waits for ActivityLogExport.MappingSettingsForm (out until TaskFolderService builds); define the constant then.
         Dim changeTemplateInstanceOption As New ActivityLogExport.MappingSettingsForm(True)
         changeTemplateInstanceOption.ShowDialog(Me)
-#End If
         Me.processStatusUpdater.StartProcess(Me, "GetSharePointData", Nothing)
         Me.ReferenceTemplateComboBox.SelectedIndex = Me.ReferenceTemplateComboBox.FindStringExact(currentTemplate)
         If Me.ReferenceTemplateComboBox.SelectedIndex = -1 Then

@@ -590,10 +590,8 @@ Public Class MappingTemplatesPage
         Dim selectedPermissionTemplate As String = PermissionMappingCombo.Text
 
 
-#If MAPPING_SETTINGS_FORM Then ' Waits for ActivityLogExport.MappingSettingsForm (out until TaskFolderService builds); define the constant then.
         Dim templateForm As New ActivityLogExport.MappingSettingsForm(True)
         templateForm.ShowDialog(Me)
-#End If
 
         ' The same dtf-then-fyd order as in Load. The editor may have added, renamed or deleted
         ' template files.

@@ -242,10 +242,8 @@ Friend Class SharePointColumnsPage
         ' selection to the default entry.
         Dim contents As String = TemplateComboBox.Text
 
-#If MAPPING_SETTINGS_FORM Then ' Waits for ActivityLogExport.MappingSettingsForm (out until TaskFolderService builds); define the constant then.
         Dim dialog As New ActivityLogExport.MappingSettingsForm(True)
         dialog.ShowDialog(Me)
-#End If
 
         processStatusUpdater.ReportStatus(Me, Strings2.GetLoadTemplatesStatus(), Nothing)
 
