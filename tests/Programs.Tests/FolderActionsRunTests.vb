@@ -70,7 +70,7 @@ Public Class FolderActionsRunTests
         App.Text.Startup._credentials = Nothing
         App.Text.Startup._startTime = Date.Now
         App.Text.Startup._logFolder = Path.Combine(_root, "run")
-        System.Windows.Forms.Application.Run(New App.Text.MigrationProgressForm())
+        ListUpdaterRunTests.RunToTheEnd(New App.Text.MigrationProgressForm())
 
         Using context As New ClientContext(SiteUrl)
             For Each expected As String() In {New String() {"plan.txt", "the plan", "Approved"}, New String() {"notes.txt", "some notes", "Draft"}}

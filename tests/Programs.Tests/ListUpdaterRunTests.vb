@@ -37,6 +37,17 @@ Public Class ListUpdaterRunTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Runs 002's progress form until its worker has ended. The worker ends the run with Application.Exit, which posts
+    ''' WM_QUIT to this thread's queue after the form has closed: it is taken here, not by the next test's dialog.
+    ''' </summary>
+    Friend Shared Sub RunToTheEnd(ByVal progress As App.Text.MigrationProgressForm)
+        Dim worker As Threading.Thread = CType(GetType(App.Text.MigrationProgressForm).GetField("_taskThread", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(progress), Threading.Thread)
+        System.Windows.Forms.Application.Run(progress)
+        worker.Join(TimeSpan.FromSeconds(30))
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+
     Private Shared Function StatusOf(ByVal id As Integer) As String
         Using context As New ClientContext(SiteUrl)
             Dim item As ListItem = context.Web.Lists.GetByTitle("Contacts").GetItemById(id)
@@ -81,7 +92,7 @@ Public Class ListUpdaterRunTests
         App.Text.Startup._credentials = Nothing
         App.Text.Startup._startTime = Date.Now
         App.Text.Startup._logFolder = Path.Combine(_root, "run")
-        System.Windows.Forms.Application.Run(New App.Text.MigrationProgressForm())
+        RunToTheEnd(New App.Text.MigrationProgressForm())
 
         Assert.Equal("Done", StatusOf(1))
         Assert.Equal("Closed", StatusOf(2))
