@@ -80,6 +80,12 @@ Public Class ImportNavigatorsTests
                         FindButton(host, "Finish").PerformClick()
                     End If
                 End Sub
+            ' Messages an earlier test's windows left in the queue (a close of the active window) are handled first.
+            Dim settled As DateTime = DateTime.Now.AddMilliseconds(500)
+            While DateTime.Now < settled
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            End While
             timer.Start()
             Try
                 Return host.ShowDialog()

@@ -86,6 +86,12 @@ Public Class ImporterMappingRunTests
                     Find(Of Button)(wizard, "Finish_Button").PerformClick()
                 End If
             End Sub
+        ' Messages an earlier test's windows left in the queue (a close of the active window) are handled first.
+        Dim settled As DateTime = DateTime.Now.AddMilliseconds(500)
+        While DateTime.Now < settled
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
         dialogTimer.Start()
         wizardTimer.Start()
         Try
