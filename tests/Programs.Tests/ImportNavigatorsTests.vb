@@ -202,4 +202,32 @@ Public Class ImportNavigatorsTests
         Assert.Equal(TaskTypes.MetadataTask, saved.TaskType)
     End Sub
 
+    <Fact>
+    Public Sub MetadataUpdateWizardSavesTheEditedTask()
+        Dim existing As New TaskSettings("", TaskTypes.UpdateTask)
+        existing.TaskName = "Nightly update"
+        existing.Site.URL = "http://intranet/sites/records"
+        Assert.True(existing.Save())
+        Dim task As New TaskSettings("Nightly update", TaskTypes.UpdateTask)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "Nightly update", .TaskType = TaskTypes.UpdateTask, .ISNewTask = False, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+        Dim nameReadOnly As Boolean = False
+
+        Dim result As DialogResult = RunWizard(task, session, Function(panel) New MetadataUpdationNavigator(panel, task),
+            Sub(page)
+                If page.GetType().Name = "TaskSettingsPage" Then
+                    Dim settingsPage As Pelvera.Dockit.UIManagement.Wizard.Pages.TaskSettingsPage = CType(page, Pelvera.Dockit.UIManagement.Wizard.Pages.TaskSettingsPage)
+                    nameReadOnly = settingsPage.txtExportTaskName.ReadOnly
+                    settingsPage.txtDescription.Text = "Updates the records' metadata"
+                    EnterTaskSettings(page, settingsPage.txtExportTaskName.Text)
+                End If
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(New String() {"MappingLoadPage", "ColumnMappingPage", "FilterConditionsPage", "MappingPage", "FileVersionStatus",
+                                   "TaskSettingsPage"}, pages)
+        Assert.True(nameReadOnly)
+        Assert.Equal("Updates the records' metadata", New TaskSettings("Nightly update", TaskTypes.UpdateTask).Description)
+    End Sub
+
 End Class
