@@ -48,7 +48,7 @@ Public Class ImporterMappingRunTests
         AddHandler dialogTimer.Tick,
             Sub()
                 For Each open As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-                    If open.Visible AndAlso open.GetType().Namespace = "SharePointConnection" Then onDialog(open)
+                    If open.Visible AndAlso (open.GetType().Namespace = "SharePointConnection" OrElse open.GetType().Namespace = "MappingWizard") Then onDialog(open)
                 Next
             End Sub
         Dim wizardTimer As New Timer With {.Interval = 200}
@@ -106,7 +106,7 @@ Public Class ImporterMappingRunTests
     ''' Job 6: the mapping page of an edited task lists the permission mapping templates; the one chosen, metadata "no" and
     ''' a maximum file name length are saved with the task. Its Validate button opens the validator on the task's metadata
     ''' file: the file's items are listed, and the file name and the formula column of the chosen column mapping template
-    ''' are offered.
+    ''' are offered. Its manage-templates button opens the mapping templates window (MappingWizardForm).
     ''' </summary>
     <Fact>
     Public Sub MappingPageSavesTheChosenTemplatesAndValidatesTheTemplatesFormulas()
@@ -127,6 +127,7 @@ Public Class ImporterMappingRunTests
         Dim pages As New List(Of String)
         Dim validatorItems As New List(Of String)
         Dim validatorColumns As New List(Of String)
+        Dim templatesWindowShown As Boolean = False
 
         Dim result As DialogResult = DriveWizard(configurator,
             Sub(page)
@@ -137,8 +138,14 @@ Public Class ImporterMappingRunTests
                 Find(Of CheckBox)(page, "MaxFileNameLengthCheckBox").Checked = True
                 Find(Of TextBox)(page, "MaxFileNameLengthTextBox").Text = "64"
                 Find(Of Button)(page, "ValidateButton").PerformClick()
+                Find(Of Button)(page, "btnManageTemplates").PerformClick()
             End Sub,
             Sub(dialog)
+                If dialog.GetType().Name = "MappingWizardForm" Then
+                    templatesWindowShown = True
+                    dialog.Close()
+                    Return
+                End If
                 If dialog.GetType().Name <> "MappingValidationDialog" Then Return
                 validatorItems.AddRange(Find(Of CheckedListBox)(dialog, "ItemsListBox").Items.Cast(Of Object)().Select(Function(item) item.ToString()))
                 validatorColumns.AddRange(Find(Of ComboBox)(dialog, "ColumnsComboBox").Items.Cast(Of Object)().Select(Function(item) item.ToString()))
@@ -150,6 +157,7 @@ Public Class ImporterMappingRunTests
         Assert.Equal(New String() {Path.Combine(_root, "q1.txt")}, validatorItems)
         Assert.Equal(2, validatorColumns.Count)
         Assert.Equal("Subject", validatorColumns(1))
+        Assert.True(templatesWindowShown)
         Dim saved As New ImportModel.ContentSource("Contracts", ServerTaskType)
         Assert.Equal("Editors", saved.PermissionsMappingOptions.PermissionsTemplateName)
         Assert.Equal(MetadataOptions.DoNotImport, saved.MappingMetadata.MetadataOption)
