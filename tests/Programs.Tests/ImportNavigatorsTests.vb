@@ -230,4 +230,28 @@ Public Class ImportNavigatorsTests
         Assert.Equal("Updates the records' metadata", New TaskSettings("Nightly update", TaskTypes.UpdateTask).Description)
     End Sub
 
+    <Fact>
+    Public Sub OneDriveMetadataFileWizardSavesTheTaskWithItsBatchFile()
+        Dim batchFile As String = Path.Combine(_root, "onedrive-batch.csv")
+        File.WriteAllText(batchFile, "Path,Destination" & vbCrLf & "C:\Reports\q2.docx,Documents" & vbCrLf)
+        Dim task As New TaskSettings("", TaskTypes.CloudMetadataTask)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "", .TaskType = TaskTypes.CloudMetadataTask, .ISNewTask = True, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+
+        Dim result As DialogResult = RunWizard(task, session, Function(panel) New OneDriveMetadataFileNavigator(panel, task),
+            Sub(page)
+                Select Case page.GetType().Name
+                    Case "BatchFilePage"
+                        Find(page, "BatchFileTextBox").Text = batchFile
+                    Case "TaskSettingsPage"
+                        EnterTaskSettings(page, "OneDrive batch")
+                End Select
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(New String() {"BatchFilePage", "MappingLoadPage", "ColumnMappingPage", "MappingPage", "FileOptionsPage",
+                                   "TaskSettingsPage"}, pages)
+        Assert.Equal(batchFile, New TaskSettings("OneDrive batch", TaskTypes.CloudMetadataTask).BatchFile.BatchFileName)
+    End Sub
+
 End Class
