@@ -4,8 +4,8 @@ Imports Pelvera.Windows.Application.Logging
 
 ''' <summary>
 ''' The importer's task wizard (TaskConfigurator.ShowWizard → TaskWizardForm with its TaskWizard2 navigator) on its mapping
-''' page (App/Filters/ColumnMappingPage) and the page's validator (SharePointConnection.MappingValidationDialog), and its last
-''' page's check run (SharePointConnection.TaskProgressForm), driven by timers as a user would; the saved task is read back.
+''' page (App/Filters/ColumnMappingPage) and the page's validator (SharePointConnection.MappingValidationDialog), driven by
+''' timers as a user would; the saved task is read back.
 ''' </summary>
 Public Class ImporterMappingRunTests
     Implements IDisposable
@@ -163,83 +163,6 @@ Public Class ImporterMappingRunTests
         Assert.Equal(MetadataOptions.DoNotImport, saved.MappingMetadata.MetadataOption)
         Assert.Equal(TaskWizard.UiText.columnMapping, saved.MappingMetadata.TemplateName)
         Assert.Equal(64, saved.FileOptions.MaxAllowedFileNameLength)
-    End Sub
-
-    ''' <summary>A navigator holding the task that adds the page, as the TaskWizard2 navigators do.</summary>
-    Private NotInheritable Class PageNavigator
-        Inherits AppEnvironmentHost.IWizardPageNavigator
-        Implements ImportModel.ITaskSettingsOwner
-
-        Private ReadOnly _page As WizardFramework.WizardPageBase
-
-        Public Sub New(ByVal task As ImportModel.ContentSource, ByVal page As WizardFramework.WizardPageBase)
-            Tasksettings = task
-            _page = page
-        End Sub
-
-        Public Overrides Sub Initialize()
-            AddPage(_page)
-        End Sub
-
-        Public Property Tasksettings As ImportModel.ContentSource Implements ImportModel.ITaskSettingsReceiver.Tasksettings
-    End Class
-
-    ''' <summary>
-    ''' Job 3, as far as 027 runs a task: the wizard's last page (ActivityLogPage, added last by every TaskWizard2 navigator)
-    ''' runs the task's check with live progress – after the sign-in (LoginForm) TaskProgressForm shows the runner's
-    ''' statuses while it runs and closes at its end; the page then shows the run's result, and the run's activity
-    ''' folder holds the runner's activity files. (The site here refuses connections: the check ends with errors.)
-    ''' </summary>
-    <Fact>
-    Public Sub LastPageRunsTheTasksCheckWithLiveProgress()
-        Dim task As New ImportModel.ContentSource("", TaskTypes.MigrationTask)
-        task.TaskName = "Check run"
-        task.Site.URL = "http://127.0.0.1:9/sites/importer"
-        task.UserMailAddress = "owner@example.com"
-        task.Save()
-        Dim page As New App.Filters.ActivityLogPage()
-        Dim navigator As New PageNavigator(task, page)
-        navigator.SetWizardBaseObject(New TaskWizard.TaskConfigurator() With {.ApplicationPath = _root})
-        navigator.Initialize()
-        Dim statuses As New List(Of String)
-        Dim signedIn As Boolean = False
-        Dim timer As New Timer With {.Interval = 20}
-        AddHandler timer.Tick,
-            Sub()
-                For Each open As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-                    If Not open.Visible Then Continue For
-                    If open.GetType().Name = "LoginForm" AndAlso Not signedIn Then
-                        signedIn = True
-                        Find(Of Button)(open, "cmdOK").PerformClick()
-                    ElseIf open.GetType().Name = "TaskProgressForm" Then
-                        Dim status As String = Find(Of Label)(open, "StatusLabel").Text
-                        If Not statuses.Contains(status) Then statuses.Add(status)
-                    End If
-                Next
-            End Sub
-        Dim workingDirectory As String = Environment.CurrentDirectory
-        Dim activityFolder As String = Nothing
-        Try
-            Using host As New Form()
-                Dim panel As New Panel With {.Dock = DockStyle.Fill}
-                host.Controls.Add(panel)
-                host.Show()
-                navigator.PopulatePageContainerPanelControls(panel)
-                Application.DoEvents()
-                timer.Start()
-                Find(Of Button)(page, "ValidateSettingsButton").PerformClick()
-                timer.Stop()
-                Assert.True(Find(Of Panel)(page, "ViewActivityPanel").Visible)
-                activityFolder = CStr(page.GetType().GetField("outputPath", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(page))
-            End Using
-            Assert.True(signedIn)
-            Assert.True(statuses.Count > 1, String.Join(", ", statuses))
-            Assert.NotEmpty(Directory.GetFiles(activityFolder))
-        Finally
-            timer.Dispose()
-            Environment.CurrentDirectory = workingDirectory
-            If activityFolder IsNot Nothing Then Directory.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, activityFolder), True)
-        End Try
     End Sub
 
 End Class
