@@ -170,14 +170,14 @@ Namespace ImportModel
 
         ''' <summary>All rows of the file name in the folder path (the task's metadata file, its sheet for a workbook).</summary>
         Public Function GetValidatedData(ByVal path As String, ByVal name As String) As DataTable
-            Return New MetadataFileReader(IO.Path.Combine(path, name), MetadataSheetName).Loadvalue()
+            Return New MetadataRowsReader(IO.Path.Combine(path, name), MetadataSheetName).Loadvalue()
         End Function
 
-        Public Function GetExcelValidator() As MetadataFileReader
-            Return New MetadataFileReader(MetadataFileName, MetadataSheetName)
+        Public Function GetExcelValidator() As MetadataRowsReader
+            Return New MetadataRowsReader(MetadataFileName, MetadataSheetName)
         End Function
 
-        Public Function GetExcelValidatorCloud() As MetadataFileReader
+        Public Function GetExcelValidatorCloud() As MetadataRowsReader
             Return GetExcelValidator()
         End Function
 
@@ -211,7 +211,7 @@ Namespace ImportModel
     End Class
 
     ''' <summary>Reads all rows of a metadata file as 020's MetadataFileHelper pages it for a run.</summary>
-    Public Class MetadataFileReader
+    Public Class MetadataRowsReader
         Private ReadOnly _file As String
         Private ReadOnly _sheet As String
 
