@@ -129,6 +129,49 @@ Public Class PublishWizardNavigatorTests
         Assert.Equal(ExportWizard.Strings2.dcm(), saved.Lookup.ColumnMappingTemplate)
     End Sub
 
+    ' Job 5's window: the mapping templates page opens the mapping templates window (ActivityLogExport.MappingSettingsForm)
+    ' from its edit button; its tree holds the template groups: the domain group names itself in the window's banner, a
+    ' group of templates shows the select-a-template page.
+    <Fact>
+    Public Sub MappingTemplatesPageOpensTheTemplatesWindow()
+        Dim shownPages As New List(Of String)
+        Dim groups As Integer
+        ' The window is modal inside the wizard: a second timer works it from the window's message loop.
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         windowTimer.Stop()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().Single()
+                                         Try
+                                             groups = window.NavigationTreeView.Nodes.Count
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(0)
+                                             shownPages.Add(window.SettingsTypeLabel.Text)
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(3)
+                                             shownPages.Add(window.SettingsTabControl.TabPages.Cast(Of TabPage)().Single().Name)
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
+                                   Try
+                                       CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView(ExportWizard.Strings2.MigrateSummaryForm())
+                                       windowTimer.Start()
+                                       DirectCast(wizard.Controls.Find(ExportWizard.Strings2.fys(), True)(0), Button).PerformClick()
+                                   Finally
+                                       wizard.DialogResult = DialogResult.Abort
+                                   End Try
+                               End Sub
+        timer.Start()
+        ListUpdater.Startup.Run({"publish", "PublishWindow", "Default"})
+        timer.Dispose()
+        windowTimer.Dispose()
+
+        Assert.Equal(8, groups)
+        Assert.Equal({ExportWizard.Strings2.SETTINGS_Domain(), "SelectNodeTabPage"}, shownPages)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)

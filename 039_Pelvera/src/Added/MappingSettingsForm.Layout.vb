@@ -5,7 +5,8 @@
 ' attribute, list template, select-node, permission – MappingSettingsForm.2.vb ShowTabPage), each page's grids, lists,
 ' text boxes and buttons; the tree's root groups; and the handlers the form's files hold and no code joins, joined to
 ' the controls and events their names and arguments name. The controls the other halves declare and the code never
-' reads are left uncreated. One control under several names in the halves is joined (properties below).
+' reads are left uncreated; those it reads are created too (the default page's second row). One control under several
+' names in the halves is joined (properties below).
 Namespace ActivityLogExport
 Partial Class MappingSettingsForm
 
@@ -96,6 +97,7 @@ Partial Class MappingSettingsForm
     Friend WithEvents InputRow As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents imgheight As System.Windows.Forms.ImageList
     Friend WithEvents MetadataImageList As System.Windows.Forms.ImageList
+    Friend WithEvents ExtrasRow As System.Windows.Forms.FlowLayoutPanel
 
     ' The same tree, tab control and column store under the names other halves use.
     Private ReadOnly Property treeView1 As System.Windows.Forms.TreeView
@@ -227,12 +229,144 @@ Partial Class MappingSettingsForm
         Me.InputRow = New System.Windows.Forms.FlowLayoutPanel()
         Me.imgheight = New System.Windows.Forms.ImageList(Me.components)
         Me.MetadataImageList = New System.Windows.Forms.ImageList(Me.components)
+        Me.ExtrasRow = New System.Windows.Forms.FlowLayoutPanel()
         Me.RecordsGrid = New System.Windows.Forms.DataGridView()
         Me.EditableGrid = New System.Windows.Forms.DataGridView()
         Me.UserMappingGrid = New System.Windows.Forms.DataGridView()
         Me.SiteListGrid = New System.Windows.Forms.DataGridView()
         Me.SettingsTab = New System.Windows.Forms.TabPage()
+        Me.ItemsListView = New System.Windows.Forms.ListView()
+        Me.SelectionListView = New System.Windows.Forms.ListView()
+        Me.RecentListView = New System.Windows.Forms.ListView()
+        Me.HistoryListView = New System.Windows.Forms.ListView()
+        Me.SourceListView = New System.Windows.Forms.ListView()
+        Me.TargetListView = New System.Windows.Forms.ListView()
+        Me.DetailTextBox = New System.Windows.Forms.TextBox()
+        Me.SearchTextBox = New System.Windows.Forms.TextBox()
+        Me.FilterTextBox = New System.Windows.Forms.TextBox()
+        Me.UrlTextBox = New System.Windows.Forms.TextBox()
+        Me.PasswordTextBox = New System.Windows.Forms.TextBox()
+        Me.FirstLinkLabel = New System.Windows.Forms.LinkLabel()
+        Me.SecondLinkLabel = New System.Windows.Forms.LinkLabel()
+        Me.HistoryPanel = New System.Windows.Forms.Panel()
+        Me.ContentHostPanel = New System.Windows.Forms.Panel()
+        Me.ButtonPanel = New System.Windows.Forms.Panel()
+        Me.ListPanel = New System.Windows.Forms.Panel()
+        Me.SiteComboBox = New System.Windows.Forms.ComboBox()
+        Me.ListComboBox = New System.Windows.Forms.ComboBox()
+        Me.ModeComboBox = New System.Windows.Forms.ComboBox()
+        Me.MainToolStrip2 = New System.Windows.Forms.ToolStrip()
+        Me.SaveButton = New System.Windows.Forms.ToolStripButton()
+        Me.RunButton = New System.Windows.Forms.ToolStripButton()
+        Me.LoginBrowser = New System.Windows.Forms.WebBrowser()
+        Me.SourceColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.TargetColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.TypeColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.MainSplitContainer = New System.Windows.Forms.SplitContainer()
+        Me.SettingsTabControl.Name = "SettingsTabControl"
+        Me.DomainTabPage.Name = "DomainTabPage"
+        Me.UserTabPage.Name = "UserTabPage"
+        Me.SelectNodeTabPage.Name = "SelectNodeTabPage"
+        Me.PermissionTabPage.Name = "PermissionTabPage"
+        Me.MappingTabPage.Name = "MappingTabPage"
+        Me.ListTemplateTabPage.Name = "ListTemplateTabPage"
+        Me.ColumnStoreTabPage.Name = "ColumnStoreTabPage"
+        Me.BulkAttributeTabPage.Name = "BulkAttributeTabPage"
+        Me.BcsTabPage.Name = "BcsTabPage"
+        Me.DefaultTabPage.Name = "DefaultTabPage"
+        Me.NavigationTreeView.Name = "NavigationTreeView"
+        Me.listMappedColumns.Name = "listMappedColumns"
+        Me.MetadataListView.Name = "MetadataListView"
+        Me.SettingsListView.Name = "SettingsListView"
+        Me.MetadataValuesLstVw.Name = "MetadataValuesLstVw"
+        Me.OverviewListView.Name = "OverviewListView"
+        Me.olvMapColumns.Name = "olvMapColumns"
+        Me.listsListView.Name = "listsListView"
+        Me.mappingGrid.Name = "mappingGrid"
+        Me.listMappingGrid.Name = "listMappingGrid"
+        Me.uwvView.Name = "uwvView"
+        Me.Lsview.Name = "Lsview"
+        Me.ColumnRowsGrid.Name = "ColumnRowsGrid"
+        Me.TemplateGrid.Name = "TemplateGrid"
+        Me.PropertiesGrid.Name = "PropertiesGrid"
+        Me.ItemsGrid.Name = "ItemsGrid"
+        Me.valueTextBox.Name = "valueTextBox"
+        Me.nameTextBox.Name = "nameTextBox"
+        Me.txtTargetValue.Name = "txtTargetValue"
+        Me.txtSourceValue.Name = "txtSourceValue"
+        Me.sharePointColumnsTextBox.Name = "sharePointColumnsTextBox"
+        Me.metadataColumnsTextBox.Name = "metadataColumnsTextBox"
+        Me.textBoxSharePointColumn.Name = "textBoxSharePointColumn"
+        Me.textBoxMetadataColumnName.Name = "textBoxMetadataColumnName"
+        Me.ColumnValueTextBox.Name = "ColumnValueTextBox"
+        Me.ColumnNameTextBox.Name = "ColumnNameTextBox"
+        Me.removeColumnOptionButton.Name = "removeColumnOptionButton"
+        Me.removeButton.Name = "removeButton"
+        Me.clearColumnOptionsButton.Name = "clearColumnOptionsButton"
+        Me.clearButton.Name = "clearButton"
+        Me.EditColumnRowButton.Name = "EditColumnRowButton"
+        Me.DeleteNodeButton.Name = "DeleteNodeButton"
+        Me.DeleteColumnRowButton.Name = "DeleteColumnRowButton"
+        Me.DeleteAllNodesButton.Name = "DeleteAllNodesButton"
+        Me.removeListMappingButton.Name = "removeListMappingButton"
+        Me.clearListMappingsButton.Name = "clearListMappingsButton"
+        Me.btnRemoveEntry.Name = "btnRemoveEntry"
+        Me.btnEditEntry.Name = "btnEditEntry"
+        Me.MappingRemoveButton.Name = "MappingRemoveButton"
+        Me.MappingAddButton.Name = "MappingAddButton"
+        Me.ExportColumnRowsButton.Name = "ExportColumnRowsButton"
+        Me.EditNodeButton.Name = "EditNodeButton"
+        Me.AddTemplateButton.Name = "AddTemplateButton"
+        Me.AddColumnRowButton.Name = "AddColumnRowButton"
+        Me.saveListMappingButton.Name = "saveListMappingButton"
+        Me.configureButton.Name = "configureButton"
+        Me.btnSaveEntry.Name = "btnSaveEntry"
+        Me.addButton3.Name = "addButton3"
+        Me.addButton2.Name = "addButton2"
+        Me.ImportColumnRowsButton.Name = "ImportColumnRowsButton"
+        Me.EditTemplateButton.Name = "EditTemplateButton"
+        Me.EditColumnOptionButton.Name = "EditColumnOptionButton"
+        Me.DeleteTemplateButton.Name = "DeleteTemplateButton"
+        Me.DeleteColumnOptionButton.Name = "DeleteColumnOptionButton"
+        Me.ClearColumnRowsButton.Name = "ClearColumnRowsButton"
+        Me.addUpdateButton.Name = "addUpdateButton"
+        Me.AddNodeButton.Name = "AddNodeButton"
+        Me.SettingsTypeLabel.Name = "SettingsTypeLabel"
+        Me.SecondContentHostPanel.Name = "SecondContentHostPanel"
+        Me.NodeButtonsPanel.Name = "NodeButtonsPanel"
+        Me.DomainTabPageRow.Name = "DomainTabPageRow"
+        Me.UserTabPageRow.Name = "UserTabPageRow"
+        Me.DefaultTabPageRow.Name = "DefaultTabPageRow"
+        Me.MappingTabPageRow.Name = "MappingTabPageRow"
+        Me.BcsTabPageRow.Name = "BcsTabPageRow"
+        Me.SettingsTabRow.Name = "SettingsTabRow"
+        Me.ColumnStoreTabPageRow.Name = "ColumnStoreTabPageRow"
+        Me.BulkAttributeTabPageRow.Name = "BulkAttributeTabPageRow"
+        Me.ListTemplateTabPageRow.Name = "ListTemplateTabPageRow"
+        Me.SelectNodeTabPageRow.Name = "SelectNodeTabPageRow"
+        Me.PermissionTabPageRow.Name = "PermissionTabPageRow"
+        Me.InputRow.Name = "InputRow"
+        Me.ExtrasRow.Name = "ExtrasRow"
+        Me.ItemsListView.Name = "ItemsListView"
+        Me.SelectionListView.Name = "SelectionListView"
+        Me.RecentListView.Name = "RecentListView"
+        Me.HistoryListView.Name = "HistoryListView"
+        Me.SourceListView.Name = "SourceListView"
+        Me.TargetListView.Name = "TargetListView"
+        Me.DetailTextBox.Name = "DetailTextBox"
+        Me.SearchTextBox.Name = "SearchTextBox"
+        Me.FilterTextBox.Name = "FilterTextBox"
+        Me.UrlTextBox.Name = "UrlTextBox"
+        Me.PasswordTextBox.Name = "PasswordTextBox"
+        Me.FirstLinkLabel.Name = "FirstLinkLabel"
+        Me.SecondLinkLabel.Name = "SecondLinkLabel"
+        Me.HistoryPanel.Name = "HistoryPanel"
+        Me.ContentHostPanel.Name = "ContentHostPanel"
+        Me.ButtonPanel.Name = "ButtonPanel"
+        Me.ListPanel.Name = "ListPanel"
+        Me.SiteComboBox.Name = "SiteComboBox"
+        Me.ListComboBox.Name = "ListComboBox"
+        Me.ModeComboBox.Name = "ModeComboBox"
         Me.MainSplitContainer.SuspendLayout()
         Me.SettingsTabControl.SuspendLayout()
         Me.SuspendLayout()
@@ -304,7 +438,36 @@ Partial Class MappingSettingsForm
         Me.ItemsGrid.Visible = False
         Me.olvMapColumns.Visible = False
         Me.SecondContentHostPanel.Visible = False
-        Me.DefaultTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.PropertiesGrid, Me.mappingGrid, Me.ItemsGrid, Me.olvMapColumns, Me.SecondContentHostPanel, Me.DefaultTabPageRow})
+        ' the lists, boxes and panels the other halves declare: a second row of the default page (the site browser,
+        ' which the code only refreshes, is left unplaced)
+        Me.SaveButton.Text = "SaveButton"
+        Me.RunButton.Text = "RunButton"
+        Me.MainToolStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SaveButton, Me.RunButton})
+        Me.ExtrasRow.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.ExtrasRow.Height = 120
+        Me.ExtrasRow.AutoScroll = True
+        Me.ItemsListView.Size = New System.Drawing.Size(160, 90)
+        Me.SelectionListView.Size = New System.Drawing.Size(160, 90)
+        Me.RecentListView.Size = New System.Drawing.Size(160, 90)
+        Me.HistoryListView.Size = New System.Drawing.Size(160, 90)
+        Me.SourceListView.Size = New System.Drawing.Size(160, 90)
+        Me.TargetListView.Size = New System.Drawing.Size(160, 90)
+        Me.DetailTextBox.Size = New System.Drawing.Size(160, 23)
+        Me.SearchTextBox.Size = New System.Drawing.Size(160, 23)
+        Me.FilterTextBox.Size = New System.Drawing.Size(160, 23)
+        Me.UrlTextBox.Size = New System.Drawing.Size(160, 23)
+        Me.PasswordTextBox.Size = New System.Drawing.Size(160, 23)
+        Me.FirstLinkLabel.Size = New System.Drawing.Size(160, 23)
+        Me.SecondLinkLabel.Size = New System.Drawing.Size(160, 23)
+        Me.HistoryPanel.Size = New System.Drawing.Size(160, 90)
+        Me.ContentHostPanel.Size = New System.Drawing.Size(160, 90)
+        Me.ButtonPanel.Size = New System.Drawing.Size(160, 90)
+        Me.ListPanel.Size = New System.Drawing.Size(160, 90)
+        Me.SiteComboBox.Size = New System.Drawing.Size(160, 23)
+        Me.ListComboBox.Size = New System.Drawing.Size(160, 23)
+        Me.ModeComboBox.Size = New System.Drawing.Size(160, 23)
+        Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.SourceListView, Me.TargetListView, Me.DetailTextBox, Me.SearchTextBox, Me.FilterTextBox, Me.UrlTextBox, Me.PasswordTextBox, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel, Me.ButtonPanel, Me.ListPanel, Me.SiteComboBox, Me.ListComboBox, Me.ModeComboBox})
+        Me.DefaultTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.PropertiesGrid, Me.mappingGrid, Me.ItemsGrid, Me.olvMapColumns, Me.SecondContentHostPanel, Me.DefaultTabPageRow, Me.ExtrasRow, Me.MainToolStrip2})
         Me.MappingTabPage.Text = "Mapping"
         Me.MappingTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.MappingTabPageRow.AutoSize = True
@@ -419,20 +582,46 @@ Partial Class MappingSettingsForm
         '
         ' the lists' views
         '
+        ' (the code files items into the lists' groups by position, up to the sixth: six groups each)
         Me.listMappedColumns.View = System.Windows.Forms.View.Details
         Me.listMappedColumns.FullRowSelect = True
+        Me.listMappedColumns.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         Me.MetadataListView.View = System.Windows.Forms.View.Details
         Me.MetadataListView.FullRowSelect = True
+        Me.MetadataListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         Me.SettingsListView.View = System.Windows.Forms.View.Details
         Me.SettingsListView.FullRowSelect = True
+        Me.SettingsListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         Me.MetadataValuesLstVw.View = System.Windows.Forms.View.Details
         Me.MetadataValuesLstVw.FullRowSelect = True
+        Me.MetadataValuesLstVw.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         Me.OverviewListView.View = System.Windows.Forms.View.Details
         Me.OverviewListView.FullRowSelect = True
+        Me.OverviewListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         Me.olvMapColumns.View = System.Windows.Forms.View.Details
         Me.olvMapColumns.FullRowSelect = True
+        Me.olvMapColumns.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         Me.listsListView.View = System.Windows.Forms.View.Details
         Me.listsListView.FullRowSelect = True
+        Me.listsListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
+        Me.ItemsListView.View = System.Windows.Forms.View.Details
+        Me.ItemsListView.FullRowSelect = True
+        Me.ItemsListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
+        Me.SelectionListView.View = System.Windows.Forms.View.Details
+        Me.SelectionListView.FullRowSelect = True
+        Me.SelectionListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
+        Me.RecentListView.View = System.Windows.Forms.View.Details
+        Me.RecentListView.FullRowSelect = True
+        Me.RecentListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
+        Me.HistoryListView.View = System.Windows.Forms.View.Details
+        Me.HistoryListView.FullRowSelect = True
+        Me.HistoryListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
+        Me.SourceListView.View = System.Windows.Forms.View.Details
+        Me.SourceListView.FullRowSelect = True
+        Me.SourceListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
+        Me.TargetListView.View = System.Windows.Forms.View.Details
+        Me.TargetListView.FullRowSelect = True
+        Me.TargetListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         '
         ' MappingSettingsForm
         '
@@ -446,6 +635,7 @@ Partial Class MappingSettingsForm
         '
         ' the handlers the form's halves hold and no code joins
         '
+        AddHandler Me.Load, AddressOf Me.InitializeMappingOptions
         AddHandler Me.Load, AddressOf Me.OnFormLoad
         AddHandler Me.FormClosing, AddressOf Me.SaveChangesOnClose
         AddHandler Me.NavigationTreeView.AfterSelect, AddressOf Me.OnTreeNodeSelected
