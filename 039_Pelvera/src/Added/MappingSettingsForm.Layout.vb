@@ -637,6 +637,7 @@ Partial Class MappingSettingsForm
         '
         AddHandler Me.Load, AddressOf Me.InitializeMappingOptions
         AddHandler Me.Load, AddressOf Me.OnFormLoad
+        AddHandler Me.Shown, AddressOf Me.RefreshProcessStatus
         AddHandler Me.FormClosing, AddressOf Me.SaveChangesOnClose
         AddHandler Me.NavigationTreeView.AfterSelect, AddressOf Me.OnTreeNodeSelected
         AddHandler Me.NavigationTreeView.BeforeSelect, AddressOf Me.SaveChangedMappings
