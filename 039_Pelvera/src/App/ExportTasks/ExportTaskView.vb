@@ -164,10 +164,8 @@ Partial Public Class ExportTaskView
                 iview = New VersioningPage(viewName, _taskSettings)
             Case Strings2.MigrateUseConnectionSettingsForm
                 iview = New MigrationRulesPage(viewName, _taskSettings)
-#If TASK_RUN_VIEW Then ' Waits for ExportWizard\TaskRunView (out: ActivityLogExport.ActivityLogReport2); define the constant once it builds.
             Case Strings2.MigrateTaskRunForm
                 iview = New TaskRunView(viewName, _taskSettings)
-#End If
             Case Strings2.ExportToXmlSettings
                 iview = New AuthenticationSchedulePage(viewName, _taskSettings)
             Case Strings2.MigrateSharePointDBSourceForm
