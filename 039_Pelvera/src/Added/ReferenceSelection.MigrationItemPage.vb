@@ -102,7 +102,6 @@ Namespace WizardFramework
 
 End Namespace
 
-#If MAPPING_SETTINGS_FORM Then
 Namespace ReferenceSelection
 
     ''' <summary>The reference column templates' manager that the settings dialog opens: the mapping templates window,
@@ -117,4 +116,3 @@ Namespace ReferenceSelection
     End Class
 
 End Namespace
-#End If

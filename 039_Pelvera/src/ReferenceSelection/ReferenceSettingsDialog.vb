@@ -89,14 +89,10 @@ Partial Public Class ReferenceSettingsDialog
 
     Private Sub TemplateButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TemplateButton.Click
 
-#If MAPPING_SETTINGS_FORM Then ' Waits for the mapping templates window (ActivityLogExport.MappingSettingsForm, out until TaskFolderService builds; Added\ReferenceSelection.MigrationItemPage.vb).
         Dim form As CharacterMappingTemplateForm = Nothing
-#End If
         Try
-#If MAPPING_SETTINGS_FORM Then
             form = New CharacterMappingTemplateForm
             form.ShowDialog()
-#End If
             ' The combo is refilled because templates may have been added or removed in the
             ' management form.
             Me.GetCommonReferenceColumnTemplates() 'Repopulate combobox after managing templates
