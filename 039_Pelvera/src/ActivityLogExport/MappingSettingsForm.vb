@@ -8,9 +8,7 @@ Partial Public Class MappingSettingsForm : Inherits Windows.Forms.Form : Impleme
     Private currentUrl As String = String.Empty
     Private authenticationMode As Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode = Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.Ntlm
     Private tokenProvider As Pelvera.SharePoint.Remoting.RequestManagement.StsProvider = Pelvera.SharePoint.Remoting.RequestManagement.StsProvider.BpcAd
-#If TASK_FOLDER_SERVICE Then ' Waits for ActivityLogExport\TaskFolderService (out: ITaskFolderBase and hashed members in no file); nothing reads the field.
     Private folderService As New TaskFolderService
-#End If
     Private selectedIndex As Integer = 0
     Private siteLookup As New Dictionary(Of String, String)
     Dim isFirstLoad As Boolean = True
