@@ -29,3 +29,49 @@ Namespace AppHost
     End Class
 
 End Namespace
+
+' The process name the export template wizard's template page (ExportTemplateWizard TemplateSettingsPage) reads from
+' its status updater's event: the key the run was started with.
+Namespace usynL
+
+    Partial Public Class StatusEventArgs
+
+        Public ReadOnly Property ProcessName() As String
+            Get
+                Return Key
+            End Get
+        End Property
+
+    End Class
+
+End Namespace
+
+' The template folders the export template wizard's template page (ExportTemplateWizard TemplateSettingsPage) lists and
+' writes its default templates to: part 035's template folders, where the mapping templates window keeps them.
+Namespace Contracts
+
+    Partial Public NotInheritable Class CredentialHelper
+
+        Public Shared Function ImportColumnMappingFilePath() As String
+            Return TaskManagerBase.ColumnMappingFolderPath
+        End Function
+
+        Public Shared Function ImportUserMappingFilePath() As String
+            Return TaskManagerBase.UserMappingFolderpath
+        End Function
+
+        Public Shared Function ImportDomainMappingFilePath() As String
+            Return TaskManagerBase.DomainMappingFolderPath
+        End Function
+
+        Public Shared Function ImportUserPermissionMappingFilePath() As String
+            Return TaskManagerBase.PermissionMappingFolderPath
+        End Function
+
+        Public Shared Function ImportListCreationOptionTemplateFilePath() As String
+            Return TaskManagerBase.ListCreationOptionFolderPath
+        End Function
+
+    End Class
+
+End Namespace

@@ -104,7 +104,10 @@ namespace Pelvera.XPlica
         Suffixwith = 7,
         // The names that 039's publish wizard mapping templates page (ExportWizard.MappingTemplatesPage) uses for its default
         // templates: aliases.
-        CreateNew = FromSharePoint
+        CreateNew = FromSharePoint,
+        // The name that 039's export template wizard (ExportTemplateWizard TemplateSettingsPage) uses for its default
+        // column template: the list's default content type.
+        UseSharePointDefault = SharePointColumn
     }
 
     /// <summary>
@@ -189,7 +192,10 @@ namespace Pelvera.XPlica
         // The names that 039's publish wizard mapping templates page (ExportWizard.MappingTemplatesPage) uses for its default
         // templates: aliases.
         BasedOnColumn = SharePointColumn,
-        DoNotModify = NotApplicable
+        DoNotModify = NotApplicable,
+        // The name that 039's export template wizard (ExportTemplateWizard TemplateSettingsPage) uses for its default
+        // column template: the date of the item's own properties.
+        PickFromFileFolderProperties = SharePointColumn
     }
 
     /// <summary>
@@ -244,7 +250,10 @@ namespace Pelvera.XPlica
         // The names that 039's publish wizard mapping templates page (ExportWizard.MappingTemplatesPage) uses for its default
         // templates: aliases.
         FixedValue = Specified,
-        DoNotModify = NotApplicable
+        DoNotModify = NotApplicable,
+        // The name that 039's export template wizard (ExportTemplateWizard TemplateSettingsPage) uses for its default
+        // column template: the SharePoint user column.
+        UseSharePointUser = SharePointColumn
     }
 
     /// <summary>
@@ -316,7 +325,10 @@ namespace Pelvera.XPlica
         Suffixwith = Append,
         // The names that 039's publish wizard mapping templates page (ExportWizard.MappingTemplatesPage) uses for its default
         // templates: aliases.
-        FixedValue = SpecificComment
+        FixedValue = SpecificComment,
+        // The name that 039's export template wizard (ExportTemplateWizard TemplateSettingsPage) uses for its default
+        // column template: added to the existing comment.
+        AddToExistingCheckIn = Append
     }
 
     // Type of the Alternate value - File/Folder Created/Modified by/date

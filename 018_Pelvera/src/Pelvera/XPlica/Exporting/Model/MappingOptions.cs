@@ -8,6 +8,8 @@ namespace Pelvera.XPlica.Exporting.Model
         ColumnMapping = UseTemplate,
         SharePointUsers = UseTemplate,
         // The names that 039's publish wizard pages (ExportWizard MappingTemplatesPage, UI.Export.IncludeMetaData) use.
-        BasedOnColumn = UseTemplate
+        BasedOnColumn = UseTemplate,
+        // The name that 039's export template wizard (ExportTemplateWizard TemplateSettingsPage) uses.
+        MappingSettings = UseTemplate
     }
 }
