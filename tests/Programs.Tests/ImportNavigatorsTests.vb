@@ -80,6 +80,12 @@ Public Class ImportNavigatorsTests
                         FindButton(host, "Finish").PerformClick()
                     End If
                 End Sub
+            ' Messages an earlier test's windows left in the queue (a close of the active window) are handled first.
+            Dim settled As DateTime = DateTime.Now.AddMilliseconds(500)
+            While DateTime.Now < settled
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            End While
             timer.Start()
             Try
                 Return host.ShowDialog()
@@ -194,6 +200,58 @@ Public Class ImportNavigatorsTests
         Dim saved As New TaskSettings("Quarterly batch", TaskTypes.MetadataTask)
         Assert.Equal(batchFile, saved.BatchFile.BatchFileName)
         Assert.Equal(TaskTypes.MetadataTask, saved.TaskType)
+    End Sub
+
+    <Fact>
+    Public Sub MetadataUpdateWizardSavesTheEditedTask()
+        Dim existing As New TaskSettings("", TaskTypes.UpdateTask)
+        existing.TaskName = "Nightly update"
+        existing.Site.URL = "http://intranet/sites/records"
+        Assert.True(existing.Save())
+        Dim task As New TaskSettings("Nightly update", TaskTypes.UpdateTask)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "Nightly update", .TaskType = TaskTypes.UpdateTask, .ISNewTask = False, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+        Dim nameReadOnly As Boolean = False
+
+        Dim result As DialogResult = RunWizard(task, session, Function(panel) New MetadataUpdationNavigator(panel, task),
+            Sub(page)
+                If page.GetType().Name = "TaskSettingsPage" Then
+                    Dim settingsPage As Pelvera.Dockit.UIManagement.Wizard.Pages.TaskSettingsPage = CType(page, Pelvera.Dockit.UIManagement.Wizard.Pages.TaskSettingsPage)
+                    nameReadOnly = settingsPage.txtExportTaskName.ReadOnly
+                    settingsPage.txtDescription.Text = "Updates the records' metadata"
+                    EnterTaskSettings(page, settingsPage.txtExportTaskName.Text)
+                End If
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(New String() {"MappingLoadPage", "ColumnMappingPage", "FilterConditionsPage", "MappingPage", "FileVersionStatus",
+                                   "TaskSettingsPage"}, pages)
+        Assert.True(nameReadOnly)
+        Assert.Equal("Updates the records' metadata", New TaskSettings("Nightly update", TaskTypes.UpdateTask).Description)
+    End Sub
+
+    <Fact>
+    Public Sub OneDriveMetadataFileWizardSavesTheTaskWithItsBatchFile()
+        Dim batchFile As String = Path.Combine(_root, "onedrive-batch.csv")
+        File.WriteAllText(batchFile, "Path,Destination" & vbCrLf & "C:\Reports\q2.docx,Documents" & vbCrLf)
+        Dim task As New TaskSettings("", TaskTypes.CloudMetadataTask)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "", .TaskType = TaskTypes.CloudMetadataTask, .ISNewTask = True, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+
+        Dim result As DialogResult = RunWizard(task, session, Function(panel) New OneDriveMetadataFileNavigator(panel, task),
+            Sub(page)
+                Select Case page.GetType().Name
+                    Case "BatchFilePage"
+                        Find(page, "BatchFileTextBox").Text = batchFile
+                    Case "TaskSettingsPage"
+                        EnterTaskSettings(page, "OneDrive batch")
+                End Select
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(New String() {"BatchFilePage", "MappingLoadPage", "ColumnMappingPage", "MappingPage", "FileOptionsPage",
+                                   "TaskSettingsPage"}, pages)
+        Assert.Equal(batchFile, New TaskSettings("OneDrive batch", TaskTypes.CloudMetadataTask).BatchFile.BatchFileName)
     End Sub
 
 End Class
