@@ -61,7 +61,7 @@ Namespace App2
 
     End Class
 
-    Public Class PermissionOptionsView
+    Partial Public Class PermissionOptionsView
         Private ReadOnly _options As Pelvera.Dockit.Importing.Model.PermissionsMappingOptions
 
         Public Sub New(ByVal options As Pelvera.Dockit.Importing.Model.PermissionsMappingOptions)

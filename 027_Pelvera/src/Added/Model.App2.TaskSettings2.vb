@@ -82,6 +82,8 @@ Namespace App2
     ''' <summary>The holder of a task's settings: the task navigators (TaskNavigation).</summary>
     Public Interface ITaskSettingsHost
         Property Tasksettings() As TaskSettings2
+        ''' <summary>The destination libraries' fields by library (the column mapping view reads them).</summary>
+        Property FieldsList() As Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection)
     End Interface
 
     ''' <summary>The import wizard's navigator as its views see it: the holder of the task's settings.</summary>

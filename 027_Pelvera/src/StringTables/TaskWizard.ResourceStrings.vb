@@ -282,7 +282,7 @@ Namespace TaskWizard
             Return NameOf([COMMON_OPEN_DIALOG_FILE_TITLE])
         End Function
         Public Shared Function [COMMON_OPEN_DIALOG_FILTER](ParamArray args As Object()) As String
-            Return NameOf([COMMON_OPEN_DIALOG_FILTER])
+            Return NameOf([COMMON_OPEN_DIALOG_FILTER]) & "|*.*"
         End Function
         Public Shared Function [COMMON_USER_CRED_PANEL](ParamArray args As Object()) As String
             Return NameOf([COMMON_USER_CRED_PANEL])

@@ -19,7 +19,7 @@ Friend Class ExtendedTaskNavigator
 
     Public Property Tasksettings As App2.TaskSettings2 Implements App2.ITaskSettingsHost.Tasksettings
 
-    Public Property FieldsList As Dictionary(Of String, Importing.ImportField) Implements App2.ITaskSettingsHost.FieldsList
+    Public Property FieldsList As Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection) Implements App2.ITaskSettingsHost.FieldsList
 
     ''' <summary>
     ''' File options goes back only directly after the mapping wizard step, and InsertAfterView
@@ -38,7 +38,7 @@ Friend Class ExtendedTaskNavigator
         AllViews.AddLast(TaskWizard.ResourceStrings.CredentialsWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileImportStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MetadataFileStep())
-        AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
+        ' [waits on App/Scheduling/ColumnMappingView, not built yet] AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MappingWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileOptionsStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.ScheduleStep())
@@ -75,7 +75,7 @@ Friend Class ExtendedTaskNavigator
                 currentView = New MetadataFilePage(viewName, Tasksettings)
             Case TaskWizard.ResourceStrings.ColumnMappingStep()
 
-                currentView = New ColumnMappingView(viewName, Tasksettings)
+                ' [waits on App/Scheduling/ColumnMappingView, not built yet] currentView = New ColumnMappingView(viewName, Tasksettings)
                 currentView.Title = TaskWizard.ResourceStrings.ColumnMappingStep()
                 currentView.Description = TaskWizard.ResourceStrings.ColumnMappingDescription()
 
@@ -162,7 +162,7 @@ Friend Class ExtendedTaskNavigator
         End If
     End Sub
 
-    Public Property Web As Importing.ImportResult Implements MappingWizard.ILocalizable.Web
+    Public Property Web As ImportResult Implements MappingWizard.ILocalizable.Web
 
 #End Region
 

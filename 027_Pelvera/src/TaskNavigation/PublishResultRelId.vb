@@ -29,7 +29,7 @@ Friend Class MainTaskNavigator
         AllViews.AddLast(TaskWizard.ResourceStrings.CredentialsStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileImportStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MetadataFileStep())
-        AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
+        ' [waits on App/Scheduling/ColumnMappingView, not built yet] AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileFolderRulesStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MappingWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileOptionsStep())
@@ -77,7 +77,7 @@ Friend Class MainTaskNavigator
                 currentView = New MetadataFilePage(viewName, Tasksettings)
 
             Case TaskWizard.ResourceStrings.ColumnMappingStep()
-                currentView = New ColumnMappingView(viewName, Tasksettings)
+                ' [waits on App/Scheduling/ColumnMappingView, not built yet] currentView = New ColumnMappingView(viewName, Tasksettings)
                 ' Only the column mapping and move options steps get Title and Description set
                 ' here.
                 currentView.Title = TaskWizard.ResourceStrings.ColumnMappingStep()
@@ -177,9 +177,9 @@ Friend Class MainTaskNavigator
 
     Public Property Tasksettings As App2.TaskSettings2 Implements App2.ITaskSettingsHost.Tasksettings
 
-    Public Property FieldsList As Dictionary(Of String, Importing.ImportField) Implements App2.ITaskSettingsHost.FieldsList
+    Public Property FieldsList As Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection) Implements App2.ITaskSettingsHost.FieldsList
 
-    Public Property Web As Importing.ImportResult Implements MappingWizard.ILocalizable.Web
+    Public Property Web As ImportResult Implements MappingWizard.ILocalizable.Web
 
 #End Region
 
@@ -204,7 +204,7 @@ Public Class ReportTaskNavigator
     Protected Overrides Sub Initialize()
         AllViews.AddLast(TaskWizard.ResourceStrings.ImportSourceStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MetadataFileStep())
-        AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
+        ' [waits on App/Scheduling/ColumnMappingView, not built yet] AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileFolderRulesStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MappingWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileOptionsStep())
@@ -246,7 +246,7 @@ Public Class ReportTaskNavigator
                 currentView = New MetadataFilePage(viewName, Tasksettings)
 
             Case TaskWizard.ResourceStrings.ColumnMappingStep()
-                currentView = New ColumnMappingView(viewName, Tasksettings)
+                ' [waits on App/Scheduling/ColumnMappingView, not built yet] currentView = New ColumnMappingView(viewName, Tasksettings)
                 currentView.Title = TaskWizard.ResourceStrings.ColumnMappingStep()
                 currentView.Description = TaskWizard.ResourceStrings.ColumnMappingDescription()
             Case TaskWizard.ResourceStrings.FileFolderRulesStep()
@@ -328,7 +328,7 @@ Public Class ReportTaskNavigator
 
     Public Property Tasksettings As App2.TaskSettings2 Implements App2.ITaskSettingsHost.Tasksettings
 
-    Public Property FieldsList As Dictionary(Of String, Importing.ImportField) Implements App2.ITaskSettingsHost.FieldsList
+    Public Property FieldsList As Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection) Implements App2.ITaskSettingsHost.FieldsList
 
 #End Region
 
@@ -354,7 +354,7 @@ Friend Class SimpleTaskNavigator
 
     Protected Overrides Sub Initialize()
         AllViews.AddLast(TaskWizard.ResourceStrings.MetadataFileStep())
-        AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
+        ' [waits on App/Scheduling/ColumnMappingView, not built yet] AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileFolderRulesStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MappingWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.CheckinOptionsStep())
@@ -372,7 +372,7 @@ Friend Class SimpleTaskNavigator
                 currentView = New MetadataFilePage(viewName, Tasksettings)
 
             Case TaskWizard.ResourceStrings.ColumnMappingStep()
-                currentView = New ColumnMappingView(viewName, Tasksettings)
+                ' [waits on App/Scheduling/ColumnMappingView, not built yet] currentView = New ColumnMappingView(viewName, Tasksettings)
                 currentView.Title = TaskWizard.ResourceStrings.ColumnMappingStep()
                 currentView.Description = TaskWizard.ResourceStrings.ColumnMappingDescription()
             Case TaskWizard.ResourceStrings.FileFolderRulesStep()
@@ -443,7 +443,7 @@ Friend Class SimpleTaskNavigator
 
     Public Property Tasksettings As App2.TaskSettings2 Implements App2.ITaskSettingsHost.Tasksettings
 
-    Public Property FieldsList As Dictionary(Of String, Importing.ImportField) Implements App2.ITaskSettingsHost.FieldsList
+    Public Property FieldsList As Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection) Implements App2.ITaskSettingsHost.FieldsList
 
 #End Region
 

@@ -13,6 +13,8 @@ namespace Pelvera.Dockit
 		Consolidate_FlattenDirectoriesandconsolidatealldocumentsintoonelargedirectory = Consolidated,
 		// The names of 027's App/Credentials PermissionsPage (its twin is PermissionOptionsPage too).
 		Assigne_PermissionType = AsSource,
-		Assigne_Permission_Level = Consolidated
+		Assigne_Permission_Level = Consolidated,
+		// The name of 027's App/Scheduling MappingWizardView (the default: the source's levels).
+		Default = RespectiveLevels
 	}
 }

@@ -14,6 +14,8 @@ namespace Pelvera.Dockit
 		Migrate_MigrateNTFSPermissionsoftheusernames = MigrateNTFSPermissionFromSourceToDestinationRootFolder,
 		// The names of 027's App/Credentials PermissionsPage (its twin is PermissionOptionsPage too).
 		NO_PERMISSION = DoNoMigrateNTFSPermission,
-		DEFAULT_PERMISSION = MigrateNTFSPermissionFromSourceToDestinationRootFolder
+		DEFAULT_PERMISSION = MigrateNTFSPermissionFromSourceToDestinationRootFolder,
+		// The name of 027's App/Scheduling MappingWizardView (Yes to permission mapping: assign from the mapping template).
+		MapPermissions = AssignFromMapping
 	}
 }

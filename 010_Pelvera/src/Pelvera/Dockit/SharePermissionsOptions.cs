@@ -13,6 +13,8 @@ namespace Pelvera.Dockit
 		UseExistingSharePermission = Share,
 		// The names of 027's SharePointConnection PermissionsForm (the share-permission options of a task).
 		AssignNTFSPermissions = AssignNTFS,
-		AssignSharePermissions = AssignShare
+		AssignSharePermissions = AssignShare,
+		// The name of 027's App/Scheduling MappingWizardView (the source's NTFS permissions remain).
+		Remain = AssignNTFS
 	}
 }

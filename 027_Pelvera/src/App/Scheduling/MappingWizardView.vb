@@ -51,7 +51,7 @@ Friend Class MappingWizardView
         Get
             ' Or does not short-circuit, so IsMyFTPView is always evaluated. Finish is offered on
             ' the last page, or on any page whose parent form is not IsMyFTPView.
-            Return Navigator.NextViewName = String.Empty Or Not TaskWizard.WizardForm.IsMyFTPView(Me.ParentForm)
+            Return Navigator.NextViewName = String.Empty Or Not WizardForm.IsMyFTPView(Me.ParentForm)
         End Get
     End Property
 
@@ -225,8 +225,8 @@ Friend Class MappingWizardView
                 Me.cboPermissionMapping.Items.Clear()
                 Me.cboPermissionMapping.Items.Add("")
 
-                If Io.Directory.Exists(Contracts.AppPaths.GetMappingSettingsPath() + "\Domain") Then
-                    Dim domainMappingFiles() As String = Io.Directory.GetFiles(Contracts.AppPaths.GetMappingSettingsPath() + "\Domain")
+                If System.IO.Directory.Exists(Contracts.AppPaths.GetMappingSettingsPath() + "\Domain") Then
+                    Dim domainMappingFiles() As String = System.IO.Directory.GetFiles(Contracts.AppPaths.GetMappingSettingsPath() + "\Domain")
                     If domainMappingFiles.Length > 0 Then
                         For Each file As String In domainMappingFiles
                             ' Entries are file names without their extension, so "Corp.xml" shows
@@ -238,18 +238,18 @@ Friend Class MappingWizardView
                     End If
                 End If
 
-                If Io.Directory.Exists(Contracts.AppPaths.GetMappingSettingsPath() + "\User") Then
-                    Dim userMappingFiles() As String = Io.Directory.GetFiles(Contracts.AppPaths.GetMappingSettingsPath() + "\User")
+                If System.IO.Directory.Exists(Contracts.AppPaths.GetMappingSettingsPath() + "\User") Then
+                    Dim userMappingFiles() As String = System.IO.Directory.GetFiles(Contracts.AppPaths.GetMappingSettingsPath() + "\User")
                     If userMappingFiles.Length > 0 Then
                         For Each file As String In userMappingFiles
-                            Dim fileInfo As New Io.FileInfo(file)
+                            Dim fileInfo As New System.IO.FileInfo(file)
                             Me.cboUserMapping.Items.Add(Path.GetFileNameWithoutExtension(file))
                         Next
                     End If
                 End If
 
-                If Io.Directory.Exists(Contracts.AppPaths.GetMappingSettingsPath() + "\Permission") Then
-                    Dim permissionMappingFiles() As String = Io.Directory.GetFiles(Contracts.AppPaths.GetMappingSettingsPath() + "\Permission")
+                If System.IO.Directory.Exists(Contracts.AppPaths.GetMappingSettingsPath() + "\Permission") Then
+                    Dim permissionMappingFiles() As String = System.IO.Directory.GetFiles(Contracts.AppPaths.GetMappingSettingsPath() + "\Permission")
                     If permissionMappingFiles.Length > 0 Then
                         For Each file As String In permissionMappingFiles
                             Me.cboPermissionMapping.Items.Add(Path.GetFileNameWithoutExtension(file))
