@@ -33,7 +33,7 @@ Public Class ImportOtherVersionPagesTests
 
     ''' <summary>
     ''' Shows the wizard and drives it: each view shown gets its values from onPage, then Next (Finish once Next is off).
-    ''' A wizard stuck for a minute is closed.
+    ''' A wizard stuck for a minute (a message box, a view that does not let it on) is closed.
     ''' </summary>
     Private Function RunWizard(ByVal task As App2.TaskSettings2, ByVal session As TaskWizard.TaskConfigurator,
                                ByVal createNavigator As Func(Of Panel, Pelvera.Windows.Application.UI.NavigatorBase),
@@ -58,11 +58,12 @@ Public Class ImportOtherVersionPagesTests
                     If pages.Count > 0 AndAlso pages(pages.Count - 1) = page.GetType().Name Then Return
                     pages.Add(page.GetType().Name)
                     onPage(page)
+                    ' Clicked after the tick returns, so a message box a view shows does not stop the timer.
                     If host.NextButton.Enabled Then
-                        host.NextButton.PerformClick()
+                        host.BeginInvoke(New Action(AddressOf host.NextButton.PerformClick))
                     Else
                         timer.Stop()
-                        host.FinishButton.PerformClick()
+                        host.BeginInvoke(New Action(AddressOf host.FinishButton.PerformClick))
                     End If
                 End Sub
             timer.Start()
@@ -117,6 +118,41 @@ Public Class ImportOtherVersionPagesTests
         Assert.Equal("", saved.PermissionsMappingOptions.UserTemplateName)
         Assert.Equal("Contoso Permission", saved.PermissionsMappingOptions.PermissionsTemplateName)
         Assert.Equal(Pelvera.Dockit.NTFSMappingOptions.MapPermissions, saved.PermissionsMappingOptions.NTFSPermissionsMappingOptions)
+    End Sub
+
+    ''' <summary>
+    ''' Job 2 (edit a saved task) through the other version's main import wizard (MainTaskNavigator): the site view keeps the
+    ''' saved task's site as it is (an unchanged site of a saved task is not connected again), and making the task
+    ''' incremental on the file import step leaves the file options step out; the change is saved.
+    ''' </summary>
+    <Fact>
+    Public Sub MainTaskWizardEditingASavedTaskMakesItIncrementalWithoutTheFileOptions()
+        Directory.CreateDirectory(Path.Combine(Pelvera.DMS.TaskManager.TasksFolderPath, "Contoso nightly"))
+        Dim savedTask As New App2.TaskSettings2("", TaskTypes.MigrationTask) With {.TaskName = "Contoso nightly"}
+        savedTask.Site.URL = "http://intranet/sites/records"
+        savedTask.Site.DomainUserName = "CONTOSO\importer"
+        savedTask.Save()
+        Dim task As New App2.TaskSettings2("Contoso nightly", TaskTypes.MigrationTask)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "Contoso nightly", .TaskType = TaskTypes.MigrationTask, .ISNewTask = False, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+
+        Dim result As DialogResult = RunWizard(task, session, Function(panel) New TaskNavigation.MainTaskNavigator(panel, task),
+            Sub(page)
+                Select Case page.GetType().Name
+                    Case "ItemsSelectionPage"
+                        CType(Find(page, "IncrementalCheckBox"), CheckBox).Checked = True
+                    Case "ScheduleTaskPage"
+                        Find(page, "InteractiveProfileList").Text = "CONTOSO\importer"
+                        Find(page, "PasswordTextBox").Text = "importer-pw"
+                End Select
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(New String() {"CredentialsView", "ItemsSelectionPage", "MetadataFilePage", "FileFolderRulesView", "MappingWizardView",
+                                   "MoveOptionsView", "ScheduleTaskPage", "ActivityView"}, pages)
+        Dim saved As New TaskSettings("Contoso nightly", TaskTypes.MigrationTask)
+        Assert.True(saved.IncrementalMigrationDetails.PerformIncrementalMigration)
+        Assert.Equal("http://intranet/sites/records", saved.Site.URL)
     End Sub
 
 End Class
