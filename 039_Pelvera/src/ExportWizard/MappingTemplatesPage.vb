@@ -2,6 +2,10 @@ Imports System.IO
 Imports Pelvera.XPlica
 Imports Pelvera.XPlica.Exporting.Model
 Imports Pelvera.XPlica.UIManagement.Dialogs
+Imports SystemDateUpdateOptions = Pelvera.XPlica.SystemDateUpdateOptions
+Imports SystemUserUpdateOptions = Pelvera.XPlica.SystemUserUpdateOptions
+Imports ContentTypeOptions = Pelvera.XPlica.ContentTypeOptions
+Imports CheckInCommentOptions = Pelvera.XPlica.CheckInCommentOptions
 
 Namespace ExportWizard
 ''' <summary>
