@@ -155,4 +155,40 @@ Public Class ImportOtherVersionPagesTests
         Assert.Equal("http://intranet/sites/records", saved.Site.URL)
     End Sub
 
+    ''' <summary>
+    ''' Job 7 (check-in options of a metadata task) through the other version's metadata wizard (SimpleTaskNavigator): its
+    ''' mapping templates view offers no permission options (the task's settings action), and the check-in view's choices –
+    ''' overwrite a file checked out to another user, update without a new version – are in the saved task.
+    ''' </summary>
+    <Fact>
+    Public Sub MetadataTaskWizardSavesTheCheckInOptions()
+        Dim task As New App2.TaskSettings2("", TaskTypes.MetadataTask)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "", .TaskType = TaskTypes.MetadataTask, .ISNewTask = True, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+        Dim permissionsShown As Boolean = True
+
+        Dim result As DialogResult = RunWizard(task, session, Function(panel) New TaskNavigation.SimpleTaskNavigator(panel, task),
+            Sub(page)
+                Select Case page.GetType().Name
+                    Case "MappingWizardView"
+                        permissionsShown = Find(page, "PermissionPanel").Visible
+                    Case "CheckinOptionsView"
+                        CType(Find(page, "CUOverwriteOption"), RadioButton).Checked = True
+                        CType(Find(page, "UpdateWithoutVersionOption"), RadioButton).Checked = True
+                    Case "ScheduleTaskPage"
+                        Find(page, "txtExportTaskName").Text = "Contoso metadata"
+                        Find(page, "InteractiveProfileList").Text = "CONTOSO\importer"
+                        Find(page, "PasswordTextBox").Text = "importer-pw"
+                End Select
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(New String() {"MetadataFilePage", "FileFolderRulesView", "MappingWizardView", "CheckinOptionsView",
+                                   "ScheduleTaskPage", "ActivityView"}, pages)
+        Assert.False(permissionsShown)
+        Dim saved As New TaskSettings("Contoso metadata", TaskTypes.MetadataTask)
+        Assert.Equal(FileOptions.CheckedOutUserOptions.Overwrite, saved.FileOptions.UserCheckedOutAction)
+        Assert.True(saved.FileOptions.VersionSuppressRequired)
+    End Sub
+
 End Class
