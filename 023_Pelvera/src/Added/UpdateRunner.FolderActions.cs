@@ -41,10 +41,12 @@ namespace Pelvera.DocKIT.AllList.Updating
             {
                 case ItemActionOptions.None:
                     return _taskSettings.ActionType == BaseActionType.SynchronizeFolderFilesToDocLibrary ? ItemActionOptions.UpdateOrCreate : ItemActionOptions.CreateNew;
+                // The page's "with version" choices (AddVersion, Overwrite) keep the item's history; Replace
+                // ("without version history") deletes the item first.
                 case ItemActionOptions.AddVersion:
-                case ItemActionOptions.Replace:
-                    return ItemActionOptions.OverwriteVersion;
                 case ItemActionOptions.Overwrite:
+                    return ItemActionOptions.OverwriteVersion;
+                case ItemActionOptions.Replace:
                     return ItemActionOptions.OverwriteItem;
                 case ItemActionOptions.NotAvailable:
                     return ItemActionOptions.UpdateOrCreate;
