@@ -14,7 +14,8 @@ Imports Pelvera.Windows.Application.Logging
 ''' Job 4 of the importer UI (issue 17): a run's results. Part 010's runner imports a folder into a library on the
 ''' SharePoint stand-in and leaves its statistics and activity logs; 027's results viewer
 ''' (Pelvera.Dockit.UIManagement.TaskActivityViewer) shows them in the window that hosts the results viewers
-''' (022's CredentialDialogs.TaskActivityForm, as the list updater's start opens it for a run), and its save writes the
+''' (022's CredentialDialogs.TaskActivityForm, in which the list updater's start shows its own viewer for a run;
+''' no importer start or command creates this viewer: README says so), and its save writes the
 ''' task result workbook.
 ''' </summary>
 Public Class TaskActivityViewerTests
