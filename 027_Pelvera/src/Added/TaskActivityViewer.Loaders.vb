@@ -144,9 +144,9 @@ Namespace Pelvera.Dockit.UIManagement
                 For Each logRow As DataRow In log.Rows
                     If _cancelLoad Then Exit For
                     done += 1
-                    If Not shownKinds(RowKind(CStr(logRow("Result")))) Then Continue For
-                    Dim destination As String = CStr(logRow("DestinationPath"))
-                    Dim remarks As String = CStr(logRow("Remarks"))
+                    If Not shownKinds(RowKind(Convert.ToString(logRow("Result")))) Then Continue For
+                    Dim destination As String = Convert.ToString(logRow("DestinationPath"))
+                    Dim remarks As String = Convert.ToString(logRow("Remarks"))
                     Dim values As New List(Of Object)
                     For Each column As DataGridViewColumn In contentGridView.Columns
                         Select Case column.Name
@@ -158,13 +158,13 @@ Namespace Pelvera.Dockit.UIManagement
                             Case Dialogs.constElementSourcePath : values.Add(logRow("SourcePath"))
                             Case Dialogs.constFileSize
                                 Dim size As Double
-                                values.Add(If(Double.TryParse(CStr(logRow("Size")), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, size), CObj(size), Nothing))
-                            Case Dialogs.constFileName : values.Add(Path.GetFileName(CStr(logRow("SourcePath")).TrimEnd("\"c, "/"c)))
+                                values.Add(If(Double.TryParse(Convert.ToString(logRow("Size")), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, size), CObj(size), Nothing))
+                            Case Dialogs.constFileName : values.Add(Path.GetFileName(Convert.ToString(logRow("SourcePath")).TrimEnd("\"c, "/"c)))
                             Case Dialogs.constLibrary : values.Add(destination)
                             Case Dialogs.constNoteIconColumn : values.Add(If(String.IsNullOrEmpty(remarks), Nothing, _infoIcon))
                             Case Dialogs.constNoteColumn
                                 Dim loggedAt As Date
-                                values.Add(If(Date.TryParse(CStr(logRow("LoggingTime")), loggedAt), CObj(loggedAt), Nothing))
+                                values.Add(If(Date.TryParse(Convert.ToString(logRow("LoggingTime")), loggedAt), CObj(loggedAt), Nothing))
                             Case Else : values.Add(Nothing)
                         End Select
                     Next
