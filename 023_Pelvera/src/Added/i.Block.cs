@@ -19,7 +19,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             var block = new byte[length + (length & 1)];
             for (int n = 0; n < block.Length / 2; n++)
             {
-                char c = (char)(0x4E00 + (n % 20992));
+                char c = (char)(0x4E00 + n); // up to U+A1D9: no surrogate, no repeat
                 block[2 * n] = (byte)(c & 0xFF);
                 block[2 * n + 1] = (byte)(c >> 8);
             }
