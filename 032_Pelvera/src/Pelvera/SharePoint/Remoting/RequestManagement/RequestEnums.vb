@@ -186,13 +186,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ' The kinds 013's list exporter tells a url apart by: a folder of a web, a document of a library.
         WebFolder
         DocumentLibraryItem
+        ' 039's reference dialogs (ReferenceSelection): a list read through its form (MOSSListType), a kind of its own
+        ' that no request of this version returns.
+        Form
         ' The list updater UI's names of a list (other versions').
         SharePointList = List
         ListObject = List
-        ' 039's reference dialogs (ReferenceSelection): a list (WSSListType), and a list read through its form
-        ' (MOSSListType), a kind of its own that no request of this version returns.
+        ' 039's reference dialogs: a list (WSSListType).
         WSSListType = List
-        Form
         MOSSListType = Form
     End Enum
 
