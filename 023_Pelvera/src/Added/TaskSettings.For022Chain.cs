@@ -22,14 +22,6 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
             TaskAction = actionType;
         }
 
-        /// <summary>The navigators and ItemUpdateView: the action type.</summary>
-        [XmlIgnore]
-        public BaseActionType BaseActionType
-        {
-            get { return TaskAction; }
-            set { TaskAction = value; }
-        }
-
         /// <summary>SiteWizard/ItemUpdateView: the items to update or delete (its ContentTable).</summary>
         [XmlIgnore]
         public UpdateItemsDataFile ContentManager
