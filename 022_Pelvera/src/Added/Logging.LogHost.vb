@@ -17,6 +17,11 @@ Namespace Logging
             End Get
         End Property
 
+        ''' <summary>Logger under the name that App/MetadataPages/CredentialsWizardPage calls.</summary>
+        Public Shared Function GetInstance() As IErrorLogWriter
+            Return Logger
+        End Function
+
     End Class
 
 End Namespace

@@ -21,4 +21,38 @@ Friend NotInheritable Class MessageText
     Public Const [ShowWizardLogDescription] As String = NameOf([ShowWizardLogDescription])
     Public Const [ShowWizardLogText] As String = NameOf([ShowWizardLogText])
     Public Const [TaskSubTaskPrefix] As String = NameOf([TaskSubTaskPrefix])
+    ' App/MetadataPages/CredentialsWizardPage calls these as functions.
+    Public Shared Function [PageCaption]() As String
+        Return NameOf([PageCaption])
+    End Function
+    Public Shared Function [PageDescription]() As String
+        Return NameOf([PageDescription])
+    End Function
+    Public Shared Function [PasswordMask]() As String
+        Return NameOf([PasswordMask])
+    End Function
+    Public Shared Function [PasswordMaskTag]() As String
+        Return NameOf([PasswordMaskTag])
+    End Function
+    Public Shared Function [UserContextError]() As String
+        Return NameOf([UserContextError])
+    End Function
+    Public Shared Function [UserNameRequired]() As String
+        Return NameOf([UserNameRequired])
+    End Function
+    Public Shared Function [UserNameInvalid]() As String
+        Return NameOf([UserNameInvalid])
+    End Function
+    Public Shared Function [UserNameSeparator]() As String
+        Return NameOf([UserNameSeparator])
+    End Function
+    Public Shared Function [FindUserError]() As String
+        Return NameOf([FindUserError])
+    End Function
+    Public Shared Function [HelpBasePath]() As String
+        Return NameOf([HelpBasePath])
+    End Function
+    Public Shared Function [HelpFileName]() As String
+        Return NameOf([HelpFileName])
+    End Function
 End Class

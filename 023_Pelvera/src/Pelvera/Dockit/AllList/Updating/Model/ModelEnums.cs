@@ -94,6 +94,8 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         ContextName,
         // 022's site page of another version (SiteWizard/SiteConnectionView): the current user and a stored profile.
         Global = LoggedinUser,
-        Profile = ContextName
+        Profile = ContextName,
+        // 022's account page of a third version (App/MetadataPages/CredentialsWizardPage): a stored named account.
+        Recurring = ContextName
     }
 }

@@ -1,0 +1,97 @@
+' What the account page App/MetadataPages/CredentialsWizardPage calls and no file of the first commit holds, under
+' the names it calls (the page sits on usynL.WizardPageBase and 023's TaskSettings.DestinationSite):
+' - the page's banner and buttons: SetCaption = SetHeaderText, SetDescription = PageDescription, RefreshNavigation =
+'   RefreshButtons, WarningDialog = ShowWarning (the control marked with the page's error icon and the message shown);
+' - AppHost.CredentialStore: the stored accounts, CredentialHelpers.CredentialStore (016's profile store) under the
+'   names the page calls; AppHost.CredentialNameHelper: DOMAIN\account split (027's CredentialLookup.SplitUserName)
+'   and the help file's folder (027's ApplicationHost.AppDirectories.HelpDirectory);
+' - c.CredentialBrowserDialog: the stored accounts dialog that the page's "..." button opens, as the run-as dialog
+'   (CredentialDialogs/CredentialsForm) opens it: 039's ProfileManagerDialog;
+' - ReportingFramework.MessageCaption: the warning's caption, a string-table member (its own name as placeholder).
+Imports System.Net
+
+Namespace App.MetadataPages
+
+    Partial Public Class CredentialsWizardPage
+
+        Private Sub SetCaption(ByVal caption As String)
+            SetHeaderText(caption)
+        End Sub
+
+        Private Sub SetDescription(ByVal description As String)
+            PageDescription = description
+        End Sub
+
+        Private Sub RefreshNavigation()
+            RefreshButtons()
+        End Sub
+
+        Private Sub WarningDialog(ByVal targetControl As Control, ByVal message As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon)
+            ShowWarning(targetControl, message, caption, buttons, icon)
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace AppHost
+
+    Friend NotInheritable Class CredentialStore
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Function Contains(ByVal userName As String) As Boolean
+            Return CredentialHelpers.CredentialStore.Exists(userName)
+        End Function
+
+        Public Shared Sub AddCredential(ByVal userName As String, ByVal password As String)
+            CredentialHelpers.CredentialStore.Save(userName, password)
+        End Sub
+
+        Public Shared Sub UpdateCredential(ByVal userName As String, ByVal password As String)
+            CredentialHelpers.CredentialStore.Update(userName, password)
+        End Sub
+
+        Public Shared Function GetCredential(ByVal userName As String) As ICredentials
+            Return CredentialHelpers.CredentialStore.GetCredentials(userName)
+        End Function
+
+        Public Shared Function CachedUserCredentialNames() As String()
+            Return CredentialHelpers.CredentialStore.GetCredentials(False)
+        End Function
+
+    End Class
+
+    Friend NotInheritable Class CredentialNameHelper
+
+        Private Sub New()
+        End Sub
+
+        Public Shared Sub SplitUserName(ByVal fullName As String, ByRef userName As String, ByRef domain As String)
+            AppEnvironmentHost.CredentialLookup.SplitUserName(fullName, userName, domain)
+        End Sub
+
+        Public Shared Function GetHelpFolder() As String
+            Return ApplicationHost.AppDirectories.HelpDirectory()
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace c
+
+    Friend Class CredentialBrowserDialog
+        Inherits ProfileManagerDialog
+    End Class
+
+End Namespace
+
+Namespace ReportingFramework
+
+    Friend NotInheritable Class MessageCaption
+        Public Const [Warning] As String = NameOf([Warning])
+    End Class
+
+End Namespace
