@@ -112,7 +112,9 @@ namespace Pelvera.DocKIT.Controls
         AlternateProperty = FromCustomProperty,
         // 027's mapping validator (SharePointConnection/MappingValidationDialog) offers the comment so (its mapping page
         // shows the validator for AlternateProperty).
-        MappedColumn = AlternateProperty
+        MappedColumn = AlternateProperty,
+        // 022's twin of that validator (CredentialDialogs/ValidationDialog) names it so.
+        CustomValue = MappedColumn
     }
     
     public enum ContentApprovalStatusOptions
@@ -148,7 +150,9 @@ namespace Pelvera.DocKIT.Controls
         AlternateProperty = FromCustomProperty,
         // 027's mapping validator (SharePointConnection/MappingValidationDialog) offers the content type so (its mapping
         // page shows the validator for AlternateProperty).
-        MappedColumn = AlternateProperty }
+        MappedColumn = AlternateProperty,
+        // 022's twin of that validator (CredentialDialogs/ValidationDialog) names it so.
+        CustomValue = MappedColumn }
     public enum NameOptions
     {
         UseDefault,
@@ -174,7 +178,9 @@ namespace Pelvera.DocKIT.Controls
         CustomMetadata = FromCustomProperty, UseCustomProperty = FromCustomProperty,
         // 027's mapping validator (SharePointConnection/MappingValidationDialog) offers the name so (its mapping page
         // shows the validator for Metadata).
-        MappedColumn = FromMetadata
+        MappedColumn = FromMetadata,
+        // 022's twin of that validator (CredentialDialogs/ValidationDialog) names it so.
+        CurrentCellValue = MappedColumn
     }
 
     /// <summary>

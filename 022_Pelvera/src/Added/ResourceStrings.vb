@@ -4504,8 +4504,9 @@ Friend Class ResourceStrings
     Public Shared Function [SuccessRemark]() As String
         Return NameOf([SuccessRemark])
     End Function
+    ' The status the validator's evaluator gives a step that succeeded (CredentialDialogs/ValidationDialog reads it).
     Public Shared Function [SuccessStatus]() As String
-        Return NameOf([SuccessStatus])
+        Return nxZDiZ.DestinationClient.SuccessStatus
     End Function
     Public Shared Function [Summary]() As String
         Return NameOf([Summary])
