@@ -689,7 +689,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             Regex r = null;
             try
             {
-                // Group 1 holds the optional ", name" format suffixes before a token; group 2
+                // Group 1 holds the optional ", name" format suffixes before a token; group 3
                 // holds the field text between the %% markers.
                 r = new Regex(@"(,\s*(frac:)?[a-z]+_?[a-z]+\s*)*\%%(.*?)\%%", RegexOptions.IgnoreCase);
 
@@ -722,7 +722,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                 while (m.Success)
                 {
-                    string innerText = SolveFormula(m.Groups[1].Value, m.Groups[2].Value, metadata, fileName, out remarks);
+                    string innerText = SolveFormula(m.Groups[1].Value, m.Groups[3].Value, metadata, fileName, out remarks);
 
                     if (!string.IsNullOrEmpty(remarks))
                         sourcepath = AppendActionString(sourcepath, remarks);
