@@ -110,7 +110,7 @@ Public Class ImportOtherVersionPagesTests
             End Sub, pages)
 
         Assert.Equal(DialogResult.OK, result)
-        Assert.Equal(New String() {"BatchFilePage", "MetadataFilePage", "FileFolderRulesView", "MappingWizardView", "FileOptionsView",
+        Assert.Equal(New String() {"BatchFilePage", "MetadataFilePage", "ColumnMappingView", "FileFolderRulesView", "MappingWizardView", "FileOptionsView",
                                    "MoveOptionsView", "ScheduleTaskPage", "ActivityView"}, pages)
         Dim saved As New TaskSettings("Contoso records", TaskTypes.MigrationTask)
         Assert.Equal(batch, saved.BatchFile.BatchFileName)
@@ -148,7 +148,7 @@ Public Class ImportOtherVersionPagesTests
             End Sub, pages)
 
         Assert.Equal(DialogResult.OK, result)
-        Assert.Equal(New String() {"CredentialsView", "ItemsSelectionPage", "MetadataFilePage", "FileFolderRulesView", "MappingWizardView",
+        Assert.Equal(New String() {"CredentialsView", "ItemsSelectionPage", "MetadataFilePage", "ColumnMappingView", "FileFolderRulesView", "MappingWizardView",
                                    "MoveOptionsView", "ScheduleTaskPage", "ActivityView"}, pages)
         Dim saved As New TaskSettings("Contoso nightly", TaskTypes.MigrationTask)
         Assert.True(saved.IncrementalMigrationDetails.PerformIncrementalMigration)
@@ -183,7 +183,7 @@ Public Class ImportOtherVersionPagesTests
             End Sub, pages)
 
         Assert.Equal(DialogResult.OK, result)
-        Assert.Equal(New String() {"MetadataFilePage", "FileFolderRulesView", "MappingWizardView", "CheckinOptionsView",
+        Assert.Equal(New String() {"MetadataFilePage", "ColumnMappingView", "FileFolderRulesView", "MappingWizardView", "CheckinOptionsView",
                                    "ScheduleTaskPage", "ActivityView"}, pages)
         Assert.False(permissionsShown)
         Dim saved As New TaskSettings("Contoso metadata", TaskTypes.MetadataTask)

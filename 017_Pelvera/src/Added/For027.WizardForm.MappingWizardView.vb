@@ -10,6 +10,11 @@ Namespace Pelvera.Windows.Application.UI
             Return IsWizardMode(form)
         End Function
 
+        ''' <summary>027's App/Scheduling ColumnMappingView: the same test under the name it calls.</summary>
+        Public Shared Function IsWizardHost(ByVal form As System.Windows.Forms.Form) As Boolean
+            Return IsWizardMode(form)
+        End Function
+
     End Class
 
 End Namespace

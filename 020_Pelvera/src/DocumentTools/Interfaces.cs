@@ -174,7 +174,9 @@ namespace Pelvera.DocKIT.Controls
         CustomMetadata = FromCustomProperty, UseCustomProperty = FromCustomProperty,
         // 027's mapping validator (SharePointConnection/MappingValidationDialog) offers the name so (its mapping page
         // shows the validator for Metadata).
-        MappedColumn = FromMetadata
+        MappedColumn = FromMetadata,
+        // 027's App/Scheduling/ColumnMappingView (its MetadataNameOptions) names the name's source by the same groups.
+        None = UseDefault, MetadataFile = FromMetadata, CustomProperties = FromCustomProperty, CustomFunction = Usefunction
     }
 
     /// <summary>

@@ -38,7 +38,7 @@ Friend Class ExtendedTaskNavigator
         AllViews.AddLast(TaskWizard.ResourceStrings.CredentialsWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileImportStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MetadataFileStep())
-        ' [waits on App/Scheduling/ColumnMappingView, not built yet] AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
+        AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MappingWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileOptionsStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.ScheduleStep())
@@ -75,7 +75,7 @@ Friend Class ExtendedTaskNavigator
                 currentView = New MetadataFilePage(viewName, Tasksettings)
             Case TaskWizard.ResourceStrings.ColumnMappingStep()
 
-                ' [waits on App/Scheduling/ColumnMappingView, not built yet] currentView = New ColumnMappingView(viewName, Tasksettings)
+                currentView = New ColumnMappingView(viewName, Tasksettings)
                 currentView.Title = TaskWizard.ResourceStrings.ColumnMappingStep()
                 currentView.Description = TaskWizard.ResourceStrings.ColumnMappingDescription()
 

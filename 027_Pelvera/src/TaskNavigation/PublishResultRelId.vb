@@ -29,7 +29,7 @@ Friend Class MainTaskNavigator
         AllViews.AddLast(TaskWizard.ResourceStrings.CredentialsStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileImportStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MetadataFileStep())
-        ' [waits on App/Scheduling/ColumnMappingView, not built yet] AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
+        AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileFolderRulesStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MappingWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileOptionsStep())
@@ -77,7 +77,7 @@ Friend Class MainTaskNavigator
                 currentView = New MetadataFilePage(viewName, Tasksettings)
 
             Case TaskWizard.ResourceStrings.ColumnMappingStep()
-                ' [waits on App/Scheduling/ColumnMappingView, not built yet] currentView = New ColumnMappingView(viewName, Tasksettings)
+                currentView = New ColumnMappingView(viewName, Tasksettings)
                 ' Only the column mapping and move options steps get Title and Description set
                 ' here.
                 currentView.Title = TaskWizard.ResourceStrings.ColumnMappingStep()
@@ -204,7 +204,7 @@ Public Class ReportTaskNavigator
     Protected Overrides Sub Initialize()
         AllViews.AddLast(TaskWizard.ResourceStrings.ImportSourceStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MetadataFileStep())
-        ' [waits on App/Scheduling/ColumnMappingView, not built yet] AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
+        AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileFolderRulesStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MappingWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileOptionsStep())
@@ -246,7 +246,7 @@ Public Class ReportTaskNavigator
                 currentView = New MetadataFilePage(viewName, Tasksettings)
 
             Case TaskWizard.ResourceStrings.ColumnMappingStep()
-                ' [waits on App/Scheduling/ColumnMappingView, not built yet] currentView = New ColumnMappingView(viewName, Tasksettings)
+                currentView = New ColumnMappingView(viewName, Tasksettings)
                 currentView.Title = TaskWizard.ResourceStrings.ColumnMappingStep()
                 currentView.Description = TaskWizard.ResourceStrings.ColumnMappingDescription()
             Case TaskWizard.ResourceStrings.FileFolderRulesStep()
@@ -354,7 +354,7 @@ Friend Class SimpleTaskNavigator
 
     Protected Overrides Sub Initialize()
         AllViews.AddLast(TaskWizard.ResourceStrings.MetadataFileStep())
-        ' [waits on App/Scheduling/ColumnMappingView, not built yet] AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
+        AllViews.AddLast(TaskWizard.ResourceStrings.ColumnMappingStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.FileFolderRulesStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.MappingWizardStep())
         AllViews.AddLast(TaskWizard.ResourceStrings.CheckinOptionsStep())
@@ -372,7 +372,7 @@ Friend Class SimpleTaskNavigator
                 currentView = New MetadataFilePage(viewName, Tasksettings)
 
             Case TaskWizard.ResourceStrings.ColumnMappingStep()
-                ' [waits on App/Scheduling/ColumnMappingView, not built yet] currentView = New ColumnMappingView(viewName, Tasksettings)
+                currentView = New ColumnMappingView(viewName, Tasksettings)
                 currentView.Title = TaskWizard.ResourceStrings.ColumnMappingStep()
                 currentView.Description = TaskWizard.ResourceStrings.ColumnMappingDescription()
             Case TaskWizard.ResourceStrings.FileFolderRulesStep()

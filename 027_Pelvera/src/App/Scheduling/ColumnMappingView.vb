@@ -250,7 +250,7 @@ Namespace App.Scheduling
                 isViewLoaded = False
                 ' Must come before GetMetadataFilePropertyAvailableColumn, which returns an empty
                 ' list while colManagerSettings is Nothing.
-                colManagerSettings = ColumnManagerSettings.Create()
+                colManagerSettings = ColumnManagerSettings.ColumnManagerDetails()
                 availableMetaDataFileColumns.Clear()
                 availableMetaDataFileColumns.AddRange(GetMetadataAvailableColumn())
                 customFilePropertyColumns.Clear()
@@ -479,7 +479,7 @@ Namespace App.Scheduling
                             ' new-function placeholder, which starts an empty formula.
                             formula = CStr(IIf(formula IsNot Nothing And Not String.Equals(formula, ResourceStrings.NewFunctionText, StringComparison.InvariantCultureIgnoreCase), formula, ""))
                             Dim name As String = ""
-                            Dim dialog As MappingWizard.FormulaDialog = New MappingWizard.FormulaDialog(formula, name)
+                            Dim dialog As FormulaDialog = New FormulaDialog(formula, name)
 
                             If dialog.ShowDialog(Me) = DialogResult.OK Then
                                 ' An existing function was picked. If another choice already holds
@@ -1400,9 +1400,9 @@ Namespace App.Scheduling
             Try
                 destinationNames.Clear()
                 If (CType(dkTasksettings, Contracts.ITaskSettings).SourceType = ResourceStrings.FieldSourceType1 Or CType(dkTasksettings, Contracts.ITaskSettings).SourceType = ResourceStrings.FieldSourceType2) And CType(Navigator, App2.TaskNavigator).FieldsList IsNot Nothing AndAlso CType(Navigator, App2.TaskNavigator).FieldsList.Count > 0 Then
-                    For Each fieldEntry As KeyValuePair(Of String, SharePointModel.SPFieldCollection) In CType(Navigator, App2.TaskNavigator).FieldsList
-                        For Each field As SharePointModel.SPFieldInfo In fieldEntry.Value
-                            If Not field.IsReadOnly And (field.ParentList.ParentWeb.VersionFamily = SPVersionFamily.SharePoint2007 Or field.IsEditable) Then
+                    For Each fieldEntry As KeyValuePair(Of String, SPFieldCollection) In CType(Navigator, App2.TaskNavigator).FieldsList
+                        For Each field As SPField In fieldEntry.Value
+                            If Not field.ReadOnlyField And (field.ParentList.ParentWeb.RequestManager.VersionFamily = SPVersionFamily.SharePoint2007 Or field.IsUpdatable) Then
                                 destinationNames.Add(field.Title)
                             End If
                         Next
@@ -1526,7 +1526,7 @@ Namespace App.Scheduling
         Private Sub ProcessColumnMapping(ByVal mappingDestinationName As String)
             Try
                 metadataMapping = MappingSettings.Create(mappingDestinationName)
-                CType(metadataMapping, MappingBase).MappingName = mappingDestinationName
+                CType(metadataMapping, MappingBase).TemplateName = mappingDestinationName
                 ' Rows are written into the template's column list, which is emptied first.
                 mappingColumnList = metadataMapping.ColumnMapping.Columns
                 mappingColumnList.Clear()
@@ -1907,7 +1907,7 @@ Namespace App.Scheduling
                     For Each item As Object In columnMappingCombo.Items
                         controlCollection.Add(item.ToString)
                     Next
-                    Dim mappingDialog As New ActivityDialogs.NewTemplateDialog("", controlCollection, True)
+                    Dim mappingDialog As New Pelvera.Dockit.UIManagement.Dialogs.SaveAsNewTemplete("", controlCollection, True)
                     If mappingDialog.ShowDialog(Me) = DialogResult.OK Then
                         isSuccess = True
                         mappingName = mappingDialog.DestinationName

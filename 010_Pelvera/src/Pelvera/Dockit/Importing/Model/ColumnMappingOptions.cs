@@ -9,6 +9,8 @@ namespace Pelvera.Dockit.Importing.Model
 		ColumnMapping = UseDefault,
 		AlternateProperty = UseMappingTemplate,
 		// 027's metadata column-mapping page (Wizard/Pages/ColumnMappingPage): the task's own mapped columns, by name.
-		DefaultColumnName = UseDefault
+		DefaultColumnName = UseDefault,
+		// 027's App/Scheduling/ColumnMappingView: the rows of the task's named template, read with the metadata file.
+		ColumnsViaFileLocation = UseMappingTemplate
 	}
 }
