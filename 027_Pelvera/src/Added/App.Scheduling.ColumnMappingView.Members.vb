@@ -3,9 +3,9 @@
 ' built twin (Wizard/Pages/ColumnMappingPage) and 010's task model use:
 ' - ColumnSpec (App.vbproj alias) = the twin's ColumnInfo, one row: Name = SourceName, Title = TargetName,
 '   Description = AlternateValue, Origin = From (the view's LoadControlPanel reads a row back by these names);
-' - TaskSettings2.ColumnMappingSettings = the task's MappingMetadata under the view's names: MappingName = TemplateName
-'   (the template the importer reads, 010 TaskSettings.MappingSettings), ColumnMappingOptions, MetadataOptions =
-'   MetadataOption; FunctionTableObject = the rows the view last wrote to the task (kept with the task object: the view
+' - TaskSettings2.ColumnMappingSettings = the task's MappingMetadata under the view's names (App/Filters/ColumnMappingPage's
+'   ImportModel.ColumnMappingChoice): MappingName = ColumnMappingValue (TemplateName, the template the importer reads,
+'   010 TaskSettings.MappingSettings), ColumnMappingOptions = ColumnMappingOption, MetadataOptions = MetadataOption; FunctionTableObject = the rows the view last wrote to the task (kept with the task object: the view
 '   reads them back before the saved template); MetadataFileInfo.FieldNames = the column names of the task's metadata
 '   file (ImportModel.MetadataRowsReader); ApplyMapping(template) = the task takes that template;
 ' - Contracts.ITaskSettings.SourceType = the task's type (GetSourceType);
@@ -108,37 +108,39 @@ Namespace App2
 
     ''' <summary>The task's column mapping under the names of App/Scheduling/ColumnMappingView.</summary>
     Public Class TaskColumnMapping
+        Inherits ImportModel.ColumnMappingChoice
         Private ReadOnly _metadata As Pelvera.Dockit.Importing.Model.Metadata
         Private ReadOnly _functionTable As New FunctionTable()
 
         Public Sub New(ByVal metadata As Pelvera.Dockit.Importing.Model.Metadata)
+            MyBase.New(metadata)
             _metadata = metadata
         End Sub
 
         Public Property MappingName As String
             Get
-                Return _metadata.TemplateName
+                Return ColumnMappingValue
             End Get
             Set(ByVal value As String)
-                _metadata.TemplateName = value
+                ColumnMappingValue = value
             End Set
         End Property
 
         Public Property ColumnMappingOptions As Pelvera.Dockit.Importing.Model.ColumnMappingOptions
             Get
-                Return _metadata.ColumnMappingOptions
+                Return ColumnMappingOption
             End Get
             Set(ByVal value As Pelvera.Dockit.Importing.Model.ColumnMappingOptions)
-                _metadata.ColumnMappingOptions = value
+                ColumnMappingOption = value
             End Set
         End Property
 
         Public Property MetadataOptions As Pelvera.Dockit.Importing.Model.MetadataOptions
             Get
-                Return _metadata.MetadataOption
+                Return MetadataOption
             End Get
             Set(ByVal value As Pelvera.Dockit.Importing.Model.MetadataOptions)
-                _metadata.MetadataOption = value
+                MetadataOption = value
             End Set
         End Property
 
