@@ -180,7 +180,9 @@ namespace Pelvera.DocKIT.Controls
         // shows the validator for Metadata).
         MappedColumn = FromMetadata,
         // 022's twin of that validator (CredentialDialogs/ValidationDialog) names it so.
-        CurrentCellValue = MappedColumn
+        CurrentCellValue = MappedColumn,
+        // 027's App/Scheduling/ColumnMappingView (its MetadataNameOptions) names the name's source by the same groups.
+        None = UseDefault, MetadataFile = FromMetadata, CustomProperties = FromCustomProperty, CustomFunction = Usefunction
     }
 
     /// <summary>
