@@ -14,7 +14,7 @@ Namespace nxZDiZ
         ''' <summary>The site and account are not needed to evaluate a formula against an item's row.</summary>
         Public Sub New(ByVal siteUrl As String, ByVal userName As String, ByVal credentials As Net.ICredentials, _
                        ByVal authentication As Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode)
-            _runner = New SharePointConnection.ValidationResultStore(New ImportModel.ContentSource(siteUrl, userName))
+            _runner = New SharePointConnection.ValidationResultStore(New ImportModel.ContentSource(String.Empty, String.Empty))
             _runner.AddTable(New DataTable())
         End Sub
 
