@@ -321,16 +321,6 @@ Partial Public Class ActivityLogReport : Inherits AppHost.ExportTaskBase
     End Class
 
     Partial Private Class PageWriter : Implements IDisposable, ReportBuilder
-        Public Sub New(ByVal form As ActivityLogReport, ByVal sqlConnectionString As String)
-            Me._disposedValue = False
-            Me._PageIndex = 0
-            ' If _MaxPageRows is wider than Integer, a value outside Integer range makes CInt
-            ' throw.
-            Me._PageSize = CInt(Me._MaxPageRows)
-            Me._Form = form
-            Me._SqlConnectionString = sqlConnectionString
-        End Sub
-
         Public Sub AddRow(ByVal values() As Object, _
                           Optional ByVal isHeader As Boolean = False, _
                           Optional ByVal isLinkRow As Boolean = False, _

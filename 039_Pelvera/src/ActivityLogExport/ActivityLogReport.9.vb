@@ -17,7 +17,7 @@ Partial Public Class ActivityLogReport : Inherits AppHost.ExportTaskBase
         grid.Columns(columnIndex).ValueType = valueType
     End Sub
 
-    Private Sub AddGridColumn(ByVal grid As DataGridView, ByVal columnName As String, ByVal headerText As String, ByVal valueType As Type, Optional ByVal isIconColumn As Boolean = False)
+    Private Sub AddDataColumn(ByVal grid As DataGridView, ByVal columnName As String, ByVal headerText As String, ByVal valueType As Type, Optional ByVal isIconColumn As Boolean = False)
         If isIconColumn Then
             Dim imageColumn As New DataGridViewImageColumn()
             imageColumn.Name = columnName
