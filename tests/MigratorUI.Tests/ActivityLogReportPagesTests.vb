@@ -5,8 +5,8 @@ Imports Pelvera.XPlica.Exporting.Model
 
 ' The activity-log report pages (039 ActivityLogExport.ActivityLogReport) in the task activity viewer
 ' (MetadataViewer.TaskActivityForm), opened for a run's log entry as the publish wizard's run page opens its viewer
-' (ExportWizard.TaskRunView.LoadActivityLogViewerDialog), behind the program's licence check as the migrator's start is: the
-' program data root is a folder of this test's own.
+' (ExportWizard.TaskRunView.LoadActivityLogViewerDialog), behind the program's licence check as the migrator's start is:
+' the program data root is a folder of this test's own.
 Public Class ActivityLogReportPagesTests
     Implements IDisposable
 
@@ -19,30 +19,18 @@ Public Class ActivityLogReportPagesTests
     End Sub
 
     ' Job 4: the viewer shows the report's pages; the summary page gets its columns when it is selected, and its error
-    ' button (on at first; the user turns errors off) fills it again from the run's activity log (ActivityLogReport.8.vb RunPrimaryExport → .6.vb LoadActivityRows).
-    ' The run's log is an Access file that Mono can't open, so the fill writes its "no activity rows" row.
+    ' button (on at first; the user turns errors off) fills it again from the run's activity log
+    ' (ActivityLogReport.8.vb RunPrimaryExport → .6.vb LoadActivityRows). The run's log is an Access file that Mono
+    ' can't open, so the fill writes its "no activity rows" row.
     <Fact>
     Public Sub SummaryPageErrorButtonFillsThePageFromTheRunsLog()
-        Dim report As New ActivityLogExport.ActivityLogReport("ReportTask", "Default")
-        Dim entry As ActivityLogExport.ActivityLogEntry = CreateEntry("ReportTask", "Default", _folder & Path.DirectorySeparatorChar)
-
         Dim tabs As New List(Of String)()
         Dim overviewColumns As Integer = -1
         Dim summaryColumns As Integer = -1
         Dim summaryRow As Object = Nothing
 
-        Dim ticks As Integer = 0
-        Dim watcher As New Timer() With {.Interval = 200}
-        AddHandler watcher.Tick,
-            Sub()
-                ticks += 1
-                Dim viewer As MetadataViewer.TaskActivityForm = Application.OpenForms.OfType(Of MetadataViewer.TaskActivityForm)().FirstOrDefault()
-                If viewer Is Nothing AndAlso ticks < 100 Then Return
-                watcher.Stop()
-                If viewer Is Nothing Then Return
-                ' The display has no window manager: raise the activation that shows the pages and loads the first.
-                GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(viewer, New Object() {EventArgs.Empty})
-                Dim container As TabControl = viewer.TaskActivityPageContainer
+        ShowReport(
+            Sub(container)
                 tabs.AddRange(container.TabPages.Cast(Of TabPage)().Select(Function(t) t.Text))
                 overviewColumns = GridOf(container.TabPages(0)).Columns.Count
 
@@ -52,7 +40,39 @@ Public Class ActivityLogReportPagesTests
                 summaryColumns = summaryGrid.Columns.Count
                 CType(summaryPage.ErrorControl, ToolStripButton).Checked = False
                 If summaryGrid.Rows.Count > 0 Then summaryRow = summaryGrid.Rows(0).Cells(1).Value
-                viewer.Close()
+            End Sub)
+
+        Assert.Equal({"OverviewPageTitle", "TasksPageTitle", "SummaryPageTitle", "HistoryPageTitle", "SchedulePageTitle", "ActivityPageTitle",
+                      "SourcesPageTitle", "TargetsPageTitle", "SettingsPageTitle", "HelpPageTitle", "AboutPageTitle"}, tabs.ToArray())
+        Assert.Equal(2, overviewColumns)
+        Assert.Equal(13, summaryColumns)
+        Assert.Equal("NoActivityRows", summaryRow)
+    End Sub
+
+    ''' <summary>Opens the viewer on the report for a run of the task, as the run page does, and hands its page container
+    ''' to check once the viewer has shown the pages and loaded the first.</summary>
+    Private Sub ShowReport(ByVal check As Action(Of TabControl))
+        Dim report As New ActivityLogExport.ActivityLogReport("ReportTask", "Default")
+        Dim entry As ActivityLogExport.ActivityLogEntry = CType(Activator.CreateInstance(GetType(ActivityLogExport.ActivityLogEntry), BindingFlags.NonPublic Or BindingFlags.Instance, Nothing,
+                                                            New Object() {"ReportTask", "Default", "", "", "", "", _folder & Path.DirectorySeparatorChar}, Nothing), ActivityLogExport.ActivityLogEntry)
+        Dim viewerOpened As Boolean = False
+        Dim ticks As Integer = 0
+        Dim watcher As New Timer() With {.Interval = 200}
+        AddHandler watcher.Tick,
+            Sub()
+                ticks += 1
+                Dim viewer As MetadataViewer.TaskActivityForm = Application.OpenForms.OfType(Of MetadataViewer.TaskActivityForm)().FirstOrDefault()
+                If viewer Is Nothing AndAlso ticks < 100 Then Return
+                watcher.Stop()
+                If viewer Is Nothing Then Return
+                viewerOpened = True
+                Try
+                    ' The display has no window manager: raise the activation that shows the pages and loads the first.
+                    GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(viewer, New Object() {EventArgs.Empty})
+                    check(viewer.TaskActivityPageContainer)
+                Finally
+                    viewer.Close()
+                End Try
             End Sub
         watcher.Start()
 
@@ -63,18 +83,8 @@ Public Class ActivityLogReportPagesTests
             page.LoadActivityLogViewerDialog(entry, report)
         End Using
         watcher.Dispose()
-
-        Assert.Equal({"OverviewPageTitle", "TasksPageTitle", "SummaryPageTitle", "HistoryPageTitle", "SchedulePageTitle", "ActivityPageTitle",
-                      "SourcesPageTitle", "TargetsPageTitle", "SettingsPageTitle", "HelpPageTitle", "AboutPageTitle"}, tabs.ToArray())
-        Assert.Equal(2, overviewColumns)
-        Assert.Equal(13, summaryColumns)
-        Assert.Equal("NoActivityRows", summaryRow)
+        Assert.True(viewerOpened)
     End Sub
-
-    Private Shared Function CreateEntry(ByVal taskName As String, ByVal taskType As String, ByVal logPath As String) As ActivityLogExport.ActivityLogEntry
-        Return CType(Activator.CreateInstance(GetType(ActivityLogExport.ActivityLogEntry), BindingFlags.NonPublic Or BindingFlags.Instance, Nothing,
-                                              New Object() {taskName, taskType, "", "", "", "", logPath}, Nothing), ActivityLogExport.ActivityLogEntry)
-    End Function
 
     Private Shared Function GridOf(ByVal page As TabPage) As DataGridView
         Return AllControls(page).OfType(Of DataGridView)().First()
