@@ -2,8 +2,8 @@
 ' the names it calls (the page sits on usynL.WizardPageBase and 023's TaskSettings.DestinationSite):
 ' - the page's banner and buttons: SetCaption = SetHeaderText, SetDescription = PageDescription, RefreshNavigation =
 '   RefreshButtons, WarningDialog = ShowWarning (the control marked with the page's error icon and the message shown);
-' - AppHost.CredentialStore: the stored accounts, CredentialHelpers.CredentialStore (016's profile store) under the
-'   names the page calls; AppHost.CredentialNameHelper: DOMAIN\account split (027's CredentialLookup.SplitUserName)
+' - AppHost.CredentialStore: the stored accounts (Added/AppHost.CredentialStore.vb, shared with 039's pages);
+'   AppHost.CredentialNameHelper: DOMAIN\account split (027's CredentialLookup.SplitUserName)
 '   and the help file's folder (027's ApplicationHost.AppDirectories.HelpDirectory);
 ' - c.CredentialBrowserDialog: the stored accounts dialog that the page's "..." button opens, as the run-as dialog
 '   (CredentialDialogs/CredentialsForm) opens it: 039's ProfileManagerDialog;
@@ -35,33 +35,6 @@ Namespace App.MetadataPages
 End Namespace
 
 Namespace AppHost
-
-    Friend NotInheritable Class CredentialStore
-
-        Private Sub New()
-        End Sub
-
-        Public Shared Function Contains(ByVal userName As String) As Boolean
-            Return CredentialHelpers.CredentialStore.Exists(userName)
-        End Function
-
-        Public Shared Sub AddCredential(ByVal userName As String, ByVal password As String)
-            CredentialHelpers.CredentialStore.Save(userName, password)
-        End Sub
-
-        Public Shared Sub UpdateCredential(ByVal userName As String, ByVal password As String)
-            CredentialHelpers.CredentialStore.Update(userName, password)
-        End Sub
-
-        Public Shared Function GetCredential(ByVal userName As String) As ICredentials
-            Return CredentialHelpers.CredentialStore.GetCredentials(userName)
-        End Function
-
-        Public Shared Function CachedUserCredentialNames() As String()
-            Return CredentialHelpers.CredentialStore.GetCredentials(False)
-        End Function
-
-    End Class
 
     Friend NotInheritable Class CredentialNameHelper
 

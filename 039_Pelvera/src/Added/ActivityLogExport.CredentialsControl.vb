@@ -14,15 +14,3 @@ Namespace ActivityLogExport
 
 End Namespace
 
-Namespace AppHost
-
-    Partial Public Class CredentialStore
-
-        ''' <summary>The stored profiles' names, as the credentials control lists them.</summary>
-        Public Shared Function GetCredentialNames(ByVal sortAsListed As Boolean) As String()
-            Return GetProfileNames(sortAsListed)
-        End Function
-
-    End Class
-
-End Namespace

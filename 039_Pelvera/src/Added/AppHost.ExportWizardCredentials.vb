@@ -1,4 +1,4 @@
-' The stored profiles, the window lock and the help folder under the (hashed) names that the export wizard's credential
+' The stored profiles (members of 022's AppHost.CredentialStore), the window lock and the help folder under the (hashed) names that the export wizard's credential
 ' pages (ExportWizard\CredentialsPage, SiteCredentialsPage) call, declared nowhere and written from those pages: whether
 ' a profile is stored, its password replaced, a new profile added, the profile names (part 016's ProfileManagerBase, as
 ' the other AppHost.CredentialStore members); the window update lock a page takes on entering Load and releases with
@@ -6,30 +6,6 @@
 Imports Pelvera.DMS
 
 Namespace AppHost
-
-    Partial Public Class CredentialStore
-
-        Public Shared Function __n64860a891997523dc3945f89(ByVal profileName As String) As Boolean
-            Return ProfileManagerBase.IsProfileExists(profileName)
-        End Function
-
-        Public Shared Function __n0b651af0cda3c043356d4578(ByVal profileName As String, ByVal password As String) As Boolean
-            Return UpdateCredentialInternal(profileName, password)
-        End Function
-
-        Public Shared Function qnUIxZ(ByVal profileName As String, ByVal password As String) As Boolean
-            Return ProfileManagerBase.AddProfile(profileName, password)
-        End Function
-
-        Public Shared Function rUPwU(ByVal profileName As String, ByVal password As String) As Boolean
-            Return ProfileManagerBase.AddProfile(profileName, password)
-        End Function
-
-        Public Shared Function __n9326507cb5b36068b7c4efee(ByVal sortAsListed As Boolean) As String()
-            Return ProfileManagerBase.GetProfiles(sortAsListed)
-        End Function
-
-    End Class
 
     Partial Public NotInheritable Class GridHelper
 

@@ -97,18 +97,6 @@ Namespace AppHost
 
     End Class
 
-    Partial Public Class CredentialStore
-
-        Public Shared Function IsProfileIdExists(ByVal profileName As String) As Boolean
-            Return CredentialExists(profileName)
-        End Function
-
-        Public Shared Function GetProfiles(ByVal sortAsListed As Boolean) As String()
-            Return GetProfileNames(sortAsListed)
-        End Function
-
-    End Class
-
 End Namespace
 
 Namespace MessageResourcesNamespace

@@ -6,7 +6,7 @@
 '    under the names this page creates them by;
 '  - AccountSettingsStore: the task name checks the migrator's page makes (035's TaskManagerBase.IsValidFileName,
 '    IsTaskExists) and the "run now" choice it hands on (TaskManagerBase.RunTaskNow);
-'  - CredentialStore: the two account tests of the page's log line for a chosen account that is no stored profile
+'  - CredentialStore (022's Added/AppHost.CredentialStore.vb, with all its members): the two account tests of the page's log line for a chosen account that is no stored profile
 '    (a judgement, the names being hashed: a name was given, and it is not the signed-on account);
 '  - the task's type and its name setter under the hashed names (as PF7lmZ reads the name, Added/RemotingHelpers.vb).
 Imports System.Runtime.CompilerServices
@@ -58,20 +58,6 @@ Namespace AppHost
         Public Shared Sub eUOHfZ(ByVal runNow As Boolean)
             TaskManagerBase.RunTaskNow = runNow
         End Sub
-
-    End Class
-
-    Partial Public Class CredentialStore
-
-        ''' <summary>True when an account name was given.</summary>
-        Public Shared Function __ne53a97dc645d50aa04606784(ByVal userName As String) As Boolean
-            Return Not String.IsNullOrEmpty(userName)
-        End Function
-
-        ''' <summary>True when the name is the signed-on account (domain\user), which needs no stored profile.</summary>
-        Public Shared Function o0cs6Z(ByVal userName As String) As Boolean
-            Return String.Equals(userName, Environment.UserDomainName & "\" & Environment.UserName, StringComparison.OrdinalIgnoreCase)
-        End Function
 
     End Class
 

@@ -20,22 +20,6 @@ Namespace AppHost
 
     End Class
 
-    Partial Public Class CredentialStore
-
-        Public Shared Function Contains(ByVal profileName As String) As Boolean
-            Return CredentialExists(profileName)
-        End Function
-
-        Public Shared Function Update(ByVal profileName As String, ByVal password As String) As Boolean
-            Return UpdateCredentialInternal(profileName, password)
-        End Function
-
-        Public Shared Function Add(ByVal profileName As String, ByVal password As String) As Boolean
-            Return AddCredential(profileName, password)
-        End Function
-
-    End Class
-
     Partial Public NotInheritable Class AccountSettingsStore
 
         Public Shared Function SplitUserName(ByVal accountName As String, ByRef userName As String, ByRef domain As String) As Boolean

@@ -44,14 +44,6 @@ Namespace AppHost
 
     End Class
 
-    Partial Public Class CredentialStore
-
-        Public Shared Function HasCredentials(ByVal profileName As String) As Boolean
-            Return ProfileManagerBase.IsProfileExists(profileName)
-        End Function
-
-    End Class
-
 End Namespace
 
 Namespace MessageResourcesNamespace

@@ -28,22 +28,6 @@ Namespace AppHost
 
     End Class
 
-    Partial Public Class CredentialStore
-
-        Public Shared Function IsCredentialExist(ByVal profileName As String) As Boolean
-            Return CredentialExists(profileName)
-        End Function
-
-        Public Shared Function UpdateCredential(ByVal profileName As String, ByVal password As String) As Boolean
-            Return UpdateCredentialInternal(profileName, password)
-        End Function
-
-        Public Shared Function GetUserNames(ByVal sortAsListed As Boolean) As String()
-            Return GetProfileNames(sortAsListed)
-        End Function
-
-    End Class
-
     Partial Public NotInheritable Class AccountSettingsStore
 
         ''' <summary>Splits a typed account (domain\user or user@domain) into its user and domain.</summary>

@@ -52,18 +52,6 @@ Namespace usynL
 
 End Namespace
 
-Namespace AppHost
-
-    Partial Public Class CredentialStore
-
-        Public Shared Function GetCredentialProfiles(ByVal sortAsListed As Boolean) As String()
-            Return GetProfileNames(sortAsListed)
-        End Function
-
-    End Class
-
-End Namespace
-
 Namespace __n9571a7e38acef1757c493517
 
     Public Class ProcessException

@@ -25,19 +25,6 @@ Namespace CollectRequests
 
 End Namespace
 
-Namespace AppHost
-
-    Partial Public Class CredentialStore
-
-        ''' <summary>True when a profile of this name is stored (the content page's sign-in to the task's sites).</summary>
-        Public Shared Function HasCredential(ByVal profileName As String) As Boolean
-            Return Pelvera.DMS.ProfileManagerBase.IsProfileExists(profileName)
-        End Function
-
-    End Class
-
-End Namespace
-
 Namespace Contracts
 
     ''' <summary>The content page's window handle on entering Load (the window update lock, as the other pages take it).</summary>
