@@ -2,8 +2,8 @@ namespace Pelvera.Dockit.Importing.Model
 {
     /// <summary>
     /// Items whose errors are to be fixed on a re-import (TaskSettings.ErrorReimportItems). The settings
-    /// never fill it (PopulateErrorItemsToFixOnReimport does nothing); 027's SelectFailedItemsDialog reads
-    /// and marks its rows, by the columns below.
+    /// start it empty (PopulateErrorItemsToFixOnReimport); 027's SelectFailedItemsDialog reads and marks its
+    /// rows, by the columns below.
     /// </summary>
     public class ErrorItemsToFixOnReimport
     {

@@ -28,24 +28,26 @@ namespace Pelvera.Dockit.Importing.Model
         public const string ImportLogActionMode = "ImportLogActionMode";
         public const string ImportLogActionRemarks = "ImportLogActionRemarks";
         public const string ImportLogActionResult = "ImportLogActionResult";
-        public const string ImportLogActionSerialNumber = "ImportLogActionSerialNumber";
+        // The re-import table's columns that 027's ReImportFilter lists: the names its grid columns have in its designer,
+        // which it reads both from the grid and from the table (ReImportFilter.Names.vb).
+        public const string ImportLogActionSerialNumber = "SerialColumn";
         public const string ImportLogActionStatus = "ImportLogActionStatus";
         public const string ImportLogCharacterMapping = "ImportLogCharacterMapping";
         public const string ImportLogCleanupStarted = "ImportLogCleanupStarted";
-        public const string ImportLogDestinationCheckSum = "ImportLogDestinationCheckSum";
-        public const string ImportLogDestinationPath = "ImportLogDestinationPath";
-        public const string ImportLogDestinationPlusSourceCheckSum = "ImportLogDestinationPlusSourceCheckSum";
+        public const string ImportLogDestinationCheckSum = "UnprocessedColumn";
+        public const string ImportLogDestinationPath = "Destination";
+        public const string ImportLogDestinationPlusSourceCheckSum = "TotalColumn";
         public const string ImportLogDestinationPlusSourceSize = "ImportLogDestinationPlusSourceSize";
-        public const string ImportLogDestinationPlusSourceTotalChecksumBytes = "ImportLogDestinationPlusSourceTotalChecksumBytes";
-        public const string ImportLogDestinationSize = "ImportLogDestinationSize";
-        public const string ImportLogDoesInclude = "ImportLogDoesInclude";
-        public const string ImportLogFileSize = "ImportLogFileSize";
+        public const string ImportLogDestinationPlusSourceTotalChecksumBytes = "Errors";
+        public const string ImportLogDestinationSize = "Completed";
+        public const string ImportLogDoesInclude = "DoesIncludeColumn";
+        public const string ImportLogFileSize = "TotalSizeColumn";
         public const string ImportLogSourceAttributes = "ImportLogSourceAttributes";
         public const string ImportLogSourceCreationTime = "ImportLogSourceCreationTime";
         public const string ImportLogSourceDirectoryPart = "ImportLogSourceDirectoryPart";
-        public const string ImportLogSourceIndex = "ImportLogSourceIndex";
+        public const string ImportLogSourceIndex = "Index";
         public const string ImportLogSourceMode = "ImportLogSourceMode";
-        public const string ImportLogSourcePath = "ImportLogSourcePath";
+        public const string ImportLogSourcePath = "SettingsColumn";
         public const string ImportLogSourceSize = "ImportLogSourceSize";
         public const string ItemIndexAddedAttributeName = "ItemIndexAddedAttributeName";
         public const string ItemIndexChangeIndexAttributeName = "ItemIndexChangeIndexAttributeName";

@@ -728,19 +728,26 @@ namespace Pelvera.Dockit.Importing.Model
         }
 
         /// <summary>
-        /// Does nothing, so ReimportItems keeps returning null and calls this again on every
-        /// access.
+        /// Always replaces the current list. It is read from the earlier run's files that the
+        /// re-import screens choose (the item index, and the error activity file for docking and
+        /// document-copy tasks), and is saved to the task's re-import file.
         /// </summary>
         public void PopulateItemsToReimport()
         {
+            IReadPage reimportFiles = this as IReadPage;
+            _itemsToReimport = new ItemsToReimport(this.TaskType, reimportFiles.ReimportItemsFileName, this.TaskName, reimportFiles.ReimportErrorActivityFileName);
+            _itemsToReimport.ReimportItemActivityPath = reimportFiles.ReimportActivityFileName;
+            _itemsToReimport.ReimportItemPath = this.TaskSettingsReimportCSVFile;
+            _itemsToReimport.Read();
         }
 
         /// <summary>
-        /// Does nothing, so ErrorReimportItems keeps returning null and calls this again on every
-        /// access.
+        /// Always replaces the current list with an empty one, which the failed-items dialog
+        /// reads and marks.
         /// </summary>
         public void PopulateErrorItemsToFixOnReimport()
         {
+            _errorItemsToFixOnReimport = new ErrorItemsToFixOnReimport();
         }
         public bool IsPagewiseWork
         {
