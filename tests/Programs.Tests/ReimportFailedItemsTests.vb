@@ -121,3 +121,180 @@ Public Class ReimportFailedItemsTests
     End Sub
 
 End Class
+
+''' <summary>
+''' Job 7 of the importer, the credential profiles: 027's profile manager (SharePointConnection.CredentialManagerForm, as
+''' the task wizard's account page opens it) adds a profile through its account dialog (RunAsDialog) into the stored
+''' profiles (016's ProfileManagerBase on the credential store) and lists it.
+''' </summary>
+Public Class CredentialProfilesTests
+    Implements IDisposable
+
+    Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "credential-profiles-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(_root, "log"))
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Path.Combine(_root, "credentials.xml"))
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = Path.Combine(_root, "log")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Nothing)
+        Try
+            Directory.Delete(_root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    Private Shared Function Field(Of T As Control)(ByVal owner As Object, ByVal name As String) As T
+        Return CType(owner.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(owner), T)
+    End Function
+
+    <Fact>
+    Public Sub AddedProfileIsStoredAndListed()
+        Dim listed As New List(Of String)
+        Using manager As New SharePointConnection.CredentialManagerForm()
+            ' Both windows are modal: a timer drives them (Add, the account dialog's boxes and OK, then Close) and ends them
+            ' if they hang.
+            Dim driver As New Timer With {.Interval = 200}
+            Dim started As DateTime = DateTime.Now
+            Dim added As Boolean = False
+            Dim entered As Boolean = False
+            AddHandler driver.Tick,
+                Sub()
+                    Dim account As SharePointConnection.RunAsDialog = Application.OpenForms.OfType(Of SharePointConnection.RunAsDialog)().FirstOrDefault()
+                    If DateTime.Now - started > TimeSpan.FromSeconds(30) Then
+                        driver.Stop()
+                        If account IsNot Nothing Then account.DialogResult = DialogResult.Abort
+                        manager.DialogResult = DialogResult.Abort
+                    ElseIf Not added AndAlso manager.Visible Then
+                        added = True
+                        manager.BeginInvoke(New MethodInvoker(AddressOf Field(Of Button)(manager, "AddButton").PerformClick))
+                    ElseIf account IsNot Nothing AndAlso account.Visible AndAlso Not entered Then
+                        entered = True
+                        account.txtUserName.Text = "CONTOSO\importer"
+                        account.txtPassword.Text = "importer-pw"
+                        account.txtConfirmPassword.Text = "importer-pw"
+                        account.BeginInvoke(New MethodInvoker(AddressOf Field(Of Button)(account, "cmdOK").PerformClick))
+                    ElseIf entered AndAlso account Is Nothing Then
+                        driver.Stop()
+                        listed.AddRange(Field(Of ListBox)(manager, "ProfileList").Items.Cast(Of String)())
+                        manager.Close()
+                    End If
+                End Sub
+            driver.Start()
+            manager.ShowDialog()
+            driver.Dispose()
+        End Using
+
+        Assert.Equal(New String() {"CONTOSO\importer"}, listed)
+        Assert.True(Pelvera.DMS.ProfileManagerBase.IsProfileExists("CONTOSO\importer"))
+    End Sub
+
+End Class
+
+''' <summary>
+''' Job 7 of the importer, the schedule: the other version's task wizard (TaskNavigation.SimpleTaskNavigator in its form)
+''' with a schedule chosen on its schedule page (App/Scheduling/ScheduleTaskPage: optCreateSchedule, the run-as account
+''' and its password dialog) saves the task with its schedule (017's ScheduleTaskSettings), which is put in the scheduler
+''' (its stand-in's store).
+''' </summary>
+Public Class ScheduleTaskTests
+    Implements IDisposable
+
+    Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "schedule-task-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(_root, "log"))
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(_root, "data"))
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Path.Combine(_root, "credentials.xml"))
+        Environment.SetEnvironmentVariable(VSSSCHEDULEMGR.JobScheduler.StoreVariable, Path.Combine(_root, "schedule"))
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = Path.Combine(_root, "log")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+        For Each variable As String In New String() {"PELVERA_DATA_ROOT", "CREDENTIAL_STORE_PATH", VSSSCHEDULEMGR.JobScheduler.StoreVariable}
+            Environment.SetEnvironmentVariable(variable, Nothing)
+        Next
+        Try
+            Directory.Delete(_root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    Private Shared Function Find(ByVal parent As Control, ByVal name As String) As Control
+        Dim found As Control() = parent.Controls.Find(name, True)
+        Return If(found.Length = 0, Nothing, found(0))
+    End Function
+
+    <Fact>
+    Public Sub ScheduledTaskIsPutInTheScheduler()
+        Const TaskName As String = "Contoso nightly"
+        Dim task As New App2.TaskSettings2("", TaskTypes.MetadataTask)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "", .TaskType = TaskTypes.MetadataTask, .ISNewTask = True, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+        Dim result As DialogResult
+        Using host As New TaskNavigation.TaskNavigatorForm()
+            host.TaskSettings = task
+            host.WizardBaseObject = session
+            host.Navigator = New TaskNavigation.SimpleTaskNavigator(host.ContainerPanel, task)
+            ' The wizard and the schedule's password dialog are modal: a timer drives them (each view's values, then Next,
+            ' Finish on the last), and ends them if they hang.
+            Dim started As DateTime = DateTime.Now
+            Dim timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick,
+                Sub()
+                    If DateTime.Now - started > TimeSpan.FromSeconds(60) Then
+                        timer.Stop()
+                        For Each open As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                            open.DialogResult = DialogResult.Abort
+                        Next
+                        Return
+                    End If
+                    Dim password As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(open) open.Visible AndAlso open.GetType().Name = "SchedulePasswordDialog")
+                    If password IsNot Nothing Then
+                        Find(password, "txtPassword").Text = "runner-pw"
+                        Find(password, "txtConfirmPassword").Text = "runner-pw"
+                        password.BeginInvoke(New Action(AddressOf CType(Find(password, "cmdOk"), Button).PerformClick))
+                        Return
+                    End If
+                    If Not host.Visible OrElse host.ContainerPanel.Controls.Count = 0 Then Return
+                    Dim page As Control = host.ContainerPanel.Controls(0)
+                    If pages.Count > 0 AndAlso pages(pages.Count - 1) = page.GetType().Name Then Return
+                    pages.Add(page.GetType().Name)
+                    If page.GetType().Name = "ScheduleTaskPage" Then
+                        Find(page, "txtExportTaskName").Text = TaskName
+                        Find(page, "InteractiveProfileList").Text = "CONTOSO\importer"
+                        Find(page, "PasswordTextBox").Text = "importer-pw"
+                        CType(Find(page, "optCreateSchedule"), RadioButton).Checked = True
+                        Find(page, "txtRunAs").Text = "CONTOSO\runner"
+                        CType(Find(page, "cmbScheduledTask"), ComboBox).SelectedIndex = 0
+                    End If
+                    If host.NextButton.Enabled Then
+                        host.BeginInvoke(New Action(AddressOf host.NextButton.PerformClick))
+                    Else
+                        timer.Stop()
+                        host.BeginInvoke(New Action(AddressOf host.FinishButton.PerformClick))
+                    End If
+                End Sub
+            timer.Start()
+            result = host.ShowDialog()
+            timer.Dispose()
+        End Using
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Contains("ScheduleTaskPage", pages)
+        Assert.True(task.ScheduleSettings.EnableSchedule)
+        Assert.Equal("CONTOSO\runner", task.ScheduleSettings.UserName)
+        Assert.Equal(Pelvera.Windows.Application.Schedule.ScheduleTaskRunType.Daily, task.ScheduleSettings.ScheduleRunType)
+        ' The job in the task manager's scheduler: the run-as account and a daily trigger.
+        Dim scheduler As Object = CreateObject(Pelvera.DMS.TaskManager.JobSchedulerProgID)
+        scheduler.Connect = Pelvera.DMS.TaskManager.JobSchedulerHandle
+        Dim job As Object = scheduler.GetTask(TaskName)
+        Assert.Equal("CONTOSO\runner", CStr(job.AccountName))
+        Assert.Equal(0, CInt(job.GetTrigger(1).Type))
+    End Sub
+
+End Class
