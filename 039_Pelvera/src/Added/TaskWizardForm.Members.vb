@@ -1,7 +1,8 @@
 ' The publish wizard form's members that no file holds, written from TaskWizardForm itself: the navigator it
-' declares and never creates (created on Load for the task its Context names: App\ExportTasks\ExportTaskView over the
-' task's settings, the form's page panel), the Finish handler its constructor adds (the task saved once the navigator
-' accepts the finish step), and the title of its help message.
+' declares and never creates (created on Load for the task its Context names: App\ExportTasks\ExportTaskView,
+' WebCopyTaskView or BulkWebTaskView by the task's type, over the task's settings and the form's page panel), the
+' Finish handler its constructor adds (the task saved once the navigator accepts the finish step), and the title of
+' its help message.
 Namespace TaskWizards
 
 Partial Public Class TaskWizardForm
@@ -18,12 +19,20 @@ Partial Public Class TaskWizardForm
     End Sub
 
     ''' <summary>
-    ''' The task the Context names (saved, or new of its type) is edited by the export task navigator in the page panel;
-    ''' the first page is shown.
+    ''' The task the Context names (saved, or new of its type) is edited in the page panel by the navigator of its type,
+    ''' chosen as the migrator's task wizard chooses its own (LibraryTaskWizard.OnLoad): "Default" the export task
+    ''' navigator, "BatchTask" the web copy navigator, any other type the bulk navigator; the first page is shown.
     ''' </summary>
     Private Sub TaskWizardForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         taskSettings = Pelvera.XPlica.Exporting.Model.TaskSettings.CreateInstance(Context.TaskName, Context.TaskType)
-        Navigator = New App.ExportTasks.ExportTaskView(ContainerPanel, taskSettings)
+        Select Case Context.TaskType
+            Case "Default"
+                Navigator = New App.ExportTasks.ExportTaskView(ContainerPanel, taskSettings)
+            Case "BatchTask"
+                Navigator = New App.ExportTasks.WebCopyTaskView(ContainerPanel, taskSettings)
+            Case Else
+                Navigator = New App.ExportTasks.BulkWebTaskView(ContainerPanel, taskSettings)
+        End Select
         Navigator.StartNavigation()
     End Sub
 

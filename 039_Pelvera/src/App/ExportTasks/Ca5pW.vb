@@ -64,7 +64,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property SourceCredential As System.Net.ICredentials Implements IExportTaskHost.SourceCredential
             Get
-                Return ppyWz.RequestManager.eCA40Z()
+                Return ppyWz.RequestManager.GetCredentials()
             End Get
         End Property
 
@@ -73,7 +73,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property DestinationCredential As System.Net.ICredentials Implements IExportTaskHost.DestinationCredential
             Get
-                Return bzy.RequestManager.eCA40Z()
+                Return bzy.RequestManager.GetCredentials()
             End Get
         End Property
 
@@ -247,7 +247,7 @@ Namespace App.ExportTasks
 
             Catch ex As Exception
 
-                Logging.LogManager.GetLogger().WriteToLog(Strings2.hay(), Strings2.haz(), ex.Message)
+                Global.Logging.LogManager.GetLogger().WriteToLog(Strings2.hay(), Strings2.haz(), ex.Message)
 
             Finally
 
@@ -277,7 +277,7 @@ Namespace App.ExportTasks
 
             If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
 
-                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).Arc3KZ(isEnabled)
+                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).IsLoaded = isEnabled
 
             End If
 
@@ -396,7 +396,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property SourceCredential As System.Net.ICredentials Implements IExportTaskHost.SourceCredential
             Get
-                Return ppyWz.RequestManager.eCA40Z()
+                Return ppyWz.RequestManager.GetCredentials()
             End Get
         End Property
 
@@ -405,7 +405,7 @@ Namespace App.ExportTasks
         ''' </summary>
         Public ReadOnly Property DestinationCredential As System.Net.ICredentials Implements IExportTaskHost.DestinationCredential
             Get
-                Return cae.RequestManager.eCA40Z()
+                Return cae.RequestManager.GetCredentials()
             End Get
         End Property
 
@@ -442,7 +442,7 @@ Namespace App.ExportTasks
             __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbp())
 
             ' hbo, hbk, hbg and hbj are only listed when the retry option is not ImSJ5l.
-            If Me.m_taskSettings.retry.[option] <> RetrySettings.retry.ImSJ5l Then
+            If Me.m_taskSettings.retry.[option] <> RetrySettings.retry.No Then
 
                 __nc79228f6f72fd3b8f116fcea.AddLast(Strings2.hbo())
 
@@ -497,7 +497,7 @@ Namespace App.ExportTasks
 
                 Case Strings2.hbh()
 
-                    view = New BulkImportUserInfoPage(viewName, Me.m_taskSettings)
+                    view = New Pelvera.XPlica.UIManagement.Wizards.Views.BulkImportUserInfo(viewName, Me.m_taskSettings)
 
                 Case Strings2.hbo()
 
@@ -521,7 +521,7 @@ Namespace App.ExportTasks
 
                 Case Strings2.hbk()
 
-                    view = New BulkExportGeneralPage(viewName, Me.m_taskSettings)
+                    view = New Pelvera.XPlica.UIManagement.Wizards.Views.BulkGeneralSettingsView(viewName, Me.m_taskSettings)
 
                 Case Strings2.hat()
 
@@ -586,7 +586,7 @@ Namespace App.ExportTasks
 
             Catch ex As Exception
 
-                Logging.LogManager.GetLogger().WriteToLog(Strings2.hay(), Strings2.haz(), ex.Message)
+                Global.Logging.LogManager.GetLogger().WriteToLog(Strings2.hay(), Strings2.haz(), ex.Message)
 
             Finally
 
@@ -605,7 +605,7 @@ Namespace App.ExportTasks
 
             If Me.m_taskSettings.__n092b58ae8835945738faf618() <> Strings2.ftn() Then
 
-                If Me.m_taskSettings.BulkGeneralSettings.[option] = BulkGeneralSettings.IncludeDescendants.ByJHKx5 Then
+                If Me.m_taskSettings.BulkGeneralSettings.[option] = BulkGeneralSettings.IncludeDescendants.Specify Then
 
                     ' These pages are removed and disposed. hbl is left in the list.
                     Me.RemoveView(Strings2.hbg())
@@ -658,7 +658,7 @@ Namespace App.ExportTasks
 
             If Me.__n4fcdf216cded4d1ebcf4b029.ContainsKey(name) Then
 
-                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).Arc3KZ(isEnabled)
+                CType(Me.__n4fcdf216cded4d1ebcf4b029(name), WizardPageBase).IsLoaded = isEnabled
 
             End If
 
