@@ -57,6 +57,40 @@ Public Class BulkWebTaskTests
         Assert.Equal(BulkGeneralSettings.IncludeDescendants.None, TaskSettings.CreateInstance("PublishBulk", "Bulk").BulkGeneralSettings.option)
     End Sub
 
+    ' A batch task opens the web copy navigator: Next walks its first steps (the site and batch file steps, then the
+    ' SharePoint options page), and Finish on its task page saves the task under its type.
+    <Fact>
+    Public Sub BatchTaskOpensTheWebCopyStepsAndFinishSavesIt()
+        Dim pages As New List(Of String)
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
+                                   Try
+                                       Dim panel As Control = wizard.Controls.Find("ContainerPanel", True)(0)
+                                       Dim shownPage As Func(Of String) = Function() panel.Controls.Cast(Of Control)().Single(Function(c) c.Visible).GetType().Name
+                                       pages.Add(shownPage())
+                                       For i As Integer = 1 To 4
+                                           DirectCast(wizard.Controls.Find("NextButton", True)(0), Button).PerformClick()
+                                           pages.Add(shownPage())
+                                       Next
+                                       CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView(ExportWizard.Strings2.fyc())
+                                       pages.Add(shownPage())
+                                       wizard.Controls.Find(ExportWizard.Strings2.fto(), True)(0).Text = "PublishBatch"
+                                       DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
+                                   Finally
+                                       If wizard.DialogResult = DialogResult.None Then wizard.DialogResult = DialogResult.Abort
+                                   End Try
+                               End Sub
+        timer.Start()
+        Dim finished As Boolean = ListUpdater.Startup.Run({"publish", "PublishBatch", "BatchTask"})
+        timer.Dispose()
+
+        Assert.Equal({"ExportViewDh", "Hrmy4Z", "Csh83Z", "SharePointOptionsPage", "ExportVersionPage", "AuthenticationSchedulePage"}, pages)
+        Assert.True(finished)
+        Assert.True(File.Exists(TaskSettings.GetTaskLevelSetting("PublishBatch", "BatchTask").TaskSettingsFile))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
