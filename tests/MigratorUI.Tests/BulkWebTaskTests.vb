@@ -91,6 +91,40 @@ Public Class BulkWebTaskTests
         Assert.True(File.Exists(TaskSettings.GetTaskLevelSetting("PublishBatch", "BatchTask").TaskSettingsFile))
     End Sub
 
+    ' Next on a changed general settings page resets the later pages built from it: the user info page, shown before with
+    ' a choice left unsaved, loads the task's saved choice again when it is shown next.
+    <Fact>
+    Public Sub ChangedGeneralSettingsReloadTheUserInfoPage()
+        Dim created As TaskSettings = TaskSettings.CreateInstance("PublishBulkReset", "Bulk")
+        created.retry.option = RetrySettings.retry.Yes
+        created.BulkImportUserOptions.option = BulkImportUserInfoOptions.UserInfoOptions.SetToSystemAccount
+        Assert.True(created.Save(True, True, False))
+        Dim systemAccountShown As Boolean() = New Boolean(1) {}
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
+                                   Try
+                                       Dim navigator As Pelvera.Windows.Application.UI.INavigator = CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator)
+                                       Dim radio As Func(Of String, RadioButton) = Function(name) DirectCast(wizard.Controls.Find(name, True)(0), RadioButton)
+                                       navigator.ActivateView(ExportWizard.Strings2.hbh())
+                                       systemAccountShown(0) = radio("SystemAccountOption").Checked
+                                       radio("NoneUserOption").Checked = True
+                                       navigator.ActivateView(ExportWizard.Strings2.hbk())
+                                       DirectCast(wizard.Controls.Find("NextButton", True)(0), Button).PerformClick()
+                                       navigator.ActivateView(ExportWizard.Strings2.hbh())
+                                       systemAccountShown(1) = radio("SystemAccountOption").Checked
+                                   Finally
+                                       If wizard.DialogResult = DialogResult.None Then wizard.DialogResult = DialogResult.Abort
+                                   End Try
+                               End Sub
+        timer.Start()
+        ListUpdater.Startup.Run({"publish", "PublishBulkReset", "Bulk"})
+        timer.Dispose()
+
+        Assert.Equal({True, True}, systemAccountShown)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)

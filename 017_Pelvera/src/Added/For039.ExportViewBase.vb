@@ -43,10 +43,12 @@ End Class
 Partial Public Class WizardPageBase
 
     ''' <summary>
-    ''' Marks the page changed or unchanged (ExportTaskView: a later page built from settings an earlier page changed).
+    ''' ExportTaskView's reset of a later page built from settings an earlier page changed: False makes the page load the
+    ''' settings again the next time it is shown (as its twins do: the task wizard's DefaultTaskNavigator.SetStepLoadState
+    ''' and the web copy/bulk navigators' SetViewEnabled set IsLoaded at the same steps).
     ''' </summary>
     Public Sub SetDirty(ByVal value As Boolean)
-        IsDirty = value
+        IsLoaded = value
     End Sub
 
 End Class
