@@ -1,0 +1,492 @@
+' What the other version's connection dialogs (Dialogs/SharePointConnectForm, Dialogs/PermissionsForm,
+' Dialogs/FileBrowserForm) call and no file holds, written from their calls:
+' - ConnectionTypes.ClientConnection: the site connection (032's HttpRequestManager; its hashed Connect as
+'   SharePointClientHost.SharePointConnection2 names it), the connected web (SiteItemInfo: its URL, its connection) and
+'   the CSOM context of that web (SiteContext, a Microsoft.SharePoint.Client.ClientContext with the connection's
+'   credentials);
+' - DdmfP: a site's content as name -> kind (0 folder, 1 file, 2 list, 3 other list item), and its libraries' folders
+'   and files (0 folder, 1 file), read through the site's CSOM context;
+' - AclReader (Partial, ApplicationHost.vb): the CSOM context of a site for a credential, a site's permissions as
+'   principal -> level (0 user given rights directly, 1 read, 2 contribute/edit, 3 design/full control) and its
+'   principals (0 user, 1 group);
+' - ReportData.ReportTableReader: a list of a site read into a table (one column per field);
+' - SourceModels.WizardContext(name, address): the permission dialog's target list (the name shown, the list's address
+'   <web URL>/<list name>); its items (a task context's items to import, FileBrowserForm's grid) and its task's site;
+' - FileBrowserForm's remote tree (__n4048d5bc801d08858d6bc65e.RemoteTreeView, the destination tree of ImportForm,
+'   DestinationTreeControl, over the dialog's connection) and its site (DatabaseConnection: the connected web, its
+'   libraries, a library by URL), ActivityExport.ProjectSettings and SourceModels.__nfeef056d8539f510519c45c4 (the
+'   form's marker contracts: the form implements no member of them).
+Imports System.Net
+Imports System.Runtime.CompilerServices
+Imports Microsoft.SharePoint.Client
+Imports Pelvera.SharePoint.Remoting
+Imports Pelvera.SharePoint.Remoting.RequestManagement
+
+Namespace ConnectionTypes
+
+    ''' <summary>The CSOM context of a site (the stand-in's client library).</summary>
+    Public Class SiteContext
+        Inherits ClientContext
+
+        Public Sub New(ByVal url As String, ByVal credentials As ICredentials)
+            MyBase.New(url)
+            Me.Credentials = credentials
+        End Sub
+    End Class
+
+    Partial Public Class ClientConnection
+        Inherits HttpRequestManager
+
+        Private _connectedUrl As String = String.Empty
+
+        Public Sub New(ByVal credentials As ICredentials, ByVal requestParity As String, ByVal provider As StsProvider, ByVal parentWindow As System.Windows.Forms.Form)
+            MyBase.New(credentials, requestParity, provider, parentWindow)
+        End Sub
+
+        ''' <summary>Connect: the site's web, Nothing when the site can't be reached.</summary>
+        Public Function __nf0aee4889e3db025d72c081c(ByVal url As String, Optional ByRef fileUrl As String = "") As SiteItemInfo
+            Dim web As SPWeb = Connect(url, fileUrl)
+            If web Is Nothing Then Return Nothing
+            _connectedUrl = web.Url
+            Return New SiteItemInfo(web, Me)
+        End Function
+
+        ''' <summary>The CSOM context of the connected web.</summary>
+        Public Function JB5E2() As SiteContext
+            Return New SiteContext(_connectedUrl, Credentials)
+        End Function
+    End Class
+
+    ''' <summary>A connected web.</summary>
+    Public Class SiteItemInfo
+        Implements IDisposable
+
+        Private ReadOnly _web As SPWeb
+        Private ReadOnly _connection As ClientConnection
+
+        Public Sub New(ByVal web As SPWeb, ByVal connection As ClientConnection)
+            _web = web
+            _connection = connection
+        End Sub
+
+        ''' <summary>The web's URL.</summary>
+        Public Function __n35486bd99d56c30be7b46863() As String
+            Return _web.Url
+        End Function
+
+        ''' <summary>The connection the web was reached through.</summary>
+        Public Function kyLbyZ() As ClientConnection
+            Return _connection
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+End Namespace
+
+''' <summary>A site's content read through its CSOM context (SharePointConnectForm's summaries).</summary>
+Friend NotInheritable Class DdmfP
+    Private Sub New()
+    End Sub
+
+    ''' <summary>The site's visible lists (2) and what they hold: folders (0) and files (1) of libraries, items (3) of
+    ''' other lists; the reason comes back in errorDescription when the site can't be read.</summary>
+    Public Shared Function __na9f1ad0e20beaf42fa4d0e87(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+        Dim result As New Dictionary(Of String, Integer)
+        Try
+            For Each list As List In SiteLists(context)
+                result(list.Title) = 2
+                For Each item As ListItem In ListItems(context, list)
+                    If list.BaseType = BaseType.DocumentLibrary Then
+                        result(ItemName(item)) = If(item.FileSystemObjectType = FileSystemObjectType.Folder, 0, 1)
+                    Else
+                        result(ItemName(item)) = 3
+                    End If
+                Next
+            Next
+        Catch ex As Exception
+            errorDescription = ex.Message
+        End Try
+        Return result
+    End Function
+
+    ''' <summary>The folders (0) and files (1) of the site's visible libraries.</summary>
+    Public Shared Function __n59a020b73c32bad37074e848(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+        Dim result As New Dictionary(Of String, Integer)
+        Try
+            For Each list As List In SiteLists(context)
+                If list.BaseType <> BaseType.DocumentLibrary Then Continue For
+                For Each item As ListItem In ListItems(context, list)
+                    result(ItemName(item)) = If(item.FileSystemObjectType = FileSystemObjectType.Folder, 0, 1)
+                Next
+            Next
+        Catch ex As Exception
+            errorDescription = ex.Message
+        End Try
+        Return result
+    End Function
+
+    Private Shared Function SiteLists(ByVal context As ClientContext) As List(Of List)
+        Dim lists As ListCollection = context.Web.Lists
+        context.Load(lists)
+        context.ExecuteQuery()
+        Return lists.Where(Function(list) Not list.Hidden).ToList()
+    End Function
+
+    Friend Shared Function ListItems(ByVal context As ClientContext, ByVal list As List) As ListItemCollection
+        Dim items As ListItemCollection = list.GetItems(CamlQuery.CreateAllItemsQuery())
+        context.Load(items)
+        context.ExecuteQuery()
+        Return items
+    End Function
+
+    ''' <summary>A file's or folder's name (FileLeafRef), else the item's title.</summary>
+    Private Shared Function ItemName(ByVal item As ListItem) As String
+        Dim values As Dictionary(Of String, Object) = item.FieldValues
+        Dim name As Object = Nothing
+        If values.TryGetValue("FileLeafRef", name) AndAlso name IsNot Nothing Then Return name.ToString()
+        If values.TryGetValue("Title", name) AndAlso name IsNot Nothing Then Return name.ToString()
+        Return item.Id.ToString()
+    End Function
+End Class
+
+Namespace ApplicationHost
+
+    Partial Public Class AclReader
+
+        ''' <summary>The CSOM context of a site for a credential.</summary>
+        Public Function JB5E2(ByVal url As String, ByVal credential As ICredentials) As ConnectionTypes.SiteContext
+            Return New ConnectionTypes.SiteContext(url, credential)
+        End Function
+
+        ''' <summary>The site's role assignments as principal -> level: 0 a user given rights directly, else the group's
+        ''' highest role: 1 read, 2 contribute or edit, 3 design or full control.</summary>
+        Public Function __na9f1ad0e20beaf42fa4d0e87(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+            Dim result As New Dictionary(Of String, Integer)
+            Try
+                Dim assignments As RoleAssignmentCollection = context.Web.RoleAssignments
+                context.Load(assignments)
+                context.ExecuteQuery()
+                For Each assignment As RoleAssignment In assignments
+                    Dim member As Principal = assignment.Member
+                    If member.PrincipalType = Microsoft.SharePoint.Client.Utilities.PrincipalType.User Then
+                        result(member.LoginName) = 0
+                        Continue For
+                    End If
+                    Dim level As Integer = 1
+                    For Each role As RoleDefinition In assignment.RoleDefinitionBindings
+                        Select Case role.RoleTypeKind
+                            Case RoleType.Contributor, RoleType.Editor
+                                level = Math.Max(level, 2)
+                            Case RoleType.WebDesigner, RoleType.Administrator
+                                level = 3
+                        End Select
+                    Next
+                    result(member.Title) = level
+                Next
+            Catch ex As Exception
+                errorDescription = ex.Message
+            End Try
+            Return result
+        End Function
+
+        ''' <summary>The site's users (0) and groups (1).</summary>
+        Public Function __n59a020b73c32bad37074e848(ByVal context As ConnectionTypes.SiteContext, ByRef errorDescription As String) As Dictionary(Of String, Integer)
+            Dim result As New Dictionary(Of String, Integer)
+            Try
+                Dim users As UserCollection = context.Web.SiteUsers
+                Dim groups As GroupCollection = context.Web.SiteGroups
+                context.Load(users)
+                context.Load(groups)
+                context.ExecuteQuery()
+                For Each user As User In users
+                    result(user.LoginName) = 0
+                Next
+                For Each group As Group In groups
+                    result(group.Title) = 1
+                Next
+            Catch ex As Exception
+                errorDescription = ex.Message
+            End Try
+            Return result
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace ReportData
+
+    ''' <summary>A list of a site read into a table: one column per field of its items, one row per item.</summary>
+    Public Class ReportTableReader
+        Private _table As New DataTable()
+
+        ''' <summary>Reads the list; False when it can't be read. withFolders: folder items are rows too.</summary>
+        Public Function __n2f38affb71f54931d61dea9e(ByVal siteUrl As String, ByVal listName As String, ByVal withFolders As Boolean) As Boolean
+            Try
+                Using context As New ClientContext(siteUrl)
+                    Dim list As List = context.Web.Lists.GetByTitle(listName)
+                    Dim table As New DataTable(listName)
+                    For Each item As ListItem In DdmfP.ListItems(context, list)
+                        If Not withFolders AndAlso item.FileSystemObjectType = FileSystemObjectType.Folder Then Continue For
+                        Dim row As DataRow = table.NewRow()
+                        For Each value As KeyValuePair(Of String, Object) In item.FieldValues
+                            If Not table.Columns.Contains(value.Key) Then table.Columns.Add(value.Key)
+                            row(value.Key) = If(value.Value Is Nothing, CObj(DBNull.Value), FieldText(value.Value))
+                        Next
+                        table.Rows.Add(row)
+                    Next
+                    _table = table
+                End Using
+                Return True
+            Catch ex As Exception
+                Return False
+            End Try
+        End Function
+
+        ''' <summary>The rows read.</summary>
+        Public Function __n7a2156450da1193e2069e826() As DataTable
+            Return _table
+        End Function
+
+        Private Shared Function FieldText(ByVal value As Object) As String
+            If TypeOf value Is FieldUrlValue Then Return DirectCast(value, FieldUrlValue).Url
+            If TypeOf value Is FieldLookupValue Then Return DirectCast(value, FieldLookupValue).LookupValue
+            Return value.ToString()
+        End Function
+    End Class
+
+End Namespace
+
+Namespace SourceModels
+
+    ''' <summary>FileBrowserForm's contract (the form implements none of its members).</summary>
+    Public Interface __nfeef056d8539f510519c45c4
+    End Interface
+
+    Partial Public Class WizardContext
+
+        Private ReadOnly _targetName As String = String.Empty
+        Private ReadOnly _targetAddress As String = String.Empty
+
+        ''' <summary>The permission dialog's target: the name it is shown by, the list's address
+        ''' (&lt;web URL&gt;/&lt;list name&gt;).</summary>
+        Public Sub New(ByVal name As String, ByVal address As String)
+            _targetName = If(name, String.Empty)
+            _targetAddress = If(address, String.Empty)
+        End Sub
+
+        ''' <summary>The context's items: the task's items to import (a task's context), the name of a target.</summary>
+        Public Function __n3ade963cfeb01a2079936e1c() As ContextItems
+            Return New ContextItems(Me)
+        End Function
+
+        ''' <summary>The target list's place: its web and its name.</summary>
+        Public Function __n37dc7b5b11110b0ea2442205() As ContextLocation
+            Return New ContextLocation(_targetAddress)
+        End Function
+
+        ''' <summary>The task's site.</summary>
+        Public Function b1HBpZ() As Pelvera.Dockit.Importing.Model.SiteDetails
+            Return Task.Site
+        End Function
+
+        Friend ReadOnly Property TargetName As String
+            Get
+                Return _targetName
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The items of a wizard context.</summary>
+    Public Class ContextItems
+        Private ReadOnly _context As WizardContext
+
+        Public Sub New(ByVal context As WizardContext)
+            _context = context
+        End Sub
+
+        ''' <summary>The target's name (a site's address where the target is a site).</summary>
+        Public Function JVNoH() As String
+            Return _context.TargetName
+        End Function
+
+        ''' <summary>The task's items to import (source, destination, sort order …).</summary>
+        Public Function __n56cc21f2fc2ccf96ed248524() As DataTable
+            Return _context.Task.ItemsToImport.ContentTable
+        End Function
+
+        ''' <summary>Removes an item (its source and destination) from the task's items.</summary>
+        Public Sub XiTT(ByVal sourcePath As String, ByVal destinationPath As String)
+            _context.Task.ItemsToImport.Remove(sourcePath, destinationPath)
+        End Sub
+    End Class
+
+    ''' <summary>A list's address split into its web's URL and the list's name (a list under /Lists keeps its web).</summary>
+    Public Class ContextLocation
+        Private ReadOnly _webUrl As String = String.Empty
+        Private ReadOnly _listName As String = String.Empty
+
+        Public Sub New(ByVal address As String)
+            Dim trimmed As String = address.TrimEnd("/"c)
+            Dim slash As Integer = trimmed.LastIndexOf("/"c)
+            If slash < 0 Then Return
+            _listName = Uri.UnescapeDataString(trimmed.Substring(slash + 1))
+            _webUrl = trimmed.Substring(0, slash)
+            If _webUrl.EndsWith("/Lists", StringComparison.OrdinalIgnoreCase) Then _webUrl = _webUrl.Substring(0, _webUrl.Length - "/Lists".Length)
+        End Sub
+
+        Public Function o5Ii9() As String
+            Return _webUrl
+        End Function
+
+        Public Function RbGxkZ() As String
+            Return _listName
+        End Function
+    End Class
+
+End Namespace
+
+Namespace ActivityExport
+
+    ''' <summary>FileBrowserForm's contract (the form implements none of its members).</summary>
+    Public Interface ProjectSettings
+    End Interface
+
+    Partial Public NotInheritable Class bs
+        Private Sub New()
+        End Sub
+
+        ''' <summary>The connection's request parity (hidden: a placeholder, its own name).</summary>
+        Public Shared Function ble() As String
+            Return NameOf(ble)
+        End Function
+    End Class
+
+End Namespace
+
+Namespace __ncc4788e0565f8959b622c539
+
+    ''' <summary>FileBrowserForm's site: the connected destination web (ImportForm's SiteDataResult) with the credentials
+    ''' the form connects its remote tree with.</summary>
+    Public Class DatabaseConnection
+        Private ReadOnly _web As __n9571a7e38acef1757c493517.SiteDataResult
+        Private ReadOnly _credentials As ICredentials
+
+        Public Sub New(ByVal web As SPWeb, ByVal credentials As ICredentials)
+            _web = New __n9571a7e38acef1757c493517.SiteDataResult(web)
+            _credentials = credentials
+        End Sub
+
+        ''' <summary>The credentials of the site's connection.</summary>
+        Public ReadOnly Property hSw5eZ As ICredentials
+            Get
+                Return _credentials
+            End Get
+        End Property
+
+        ''' <summary>Nothing is held: the web's lists are read again on each call.</summary>
+        Public Sub xvePU()
+        End Sub
+
+        ''' <summary>The web's lists.</summary>
+        Public Function Fi3xsZ() As List(Of __n91f896a55e0fb7e0201555a4)
+            Return _web.Fi3xsZ().Select(Function(list) New __n91f896a55e0fb7e0201555a4(list)).ToList()
+        End Function
+
+        ''' <summary>The library that holds a URL of the web, or Nothing.</summary>
+        Public Function Ifpm9(ByVal url As String) As __na01460f4534938b7c36e111a
+            Dim library As __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a = _web.Ifpm9(url)
+            If library Is Nothing Then Return Nothing
+            Return New __na01460f4534938b7c36e111a(library.Library)
+        End Function
+    End Class
+
+    ''' <summary>A list of the web.</summary>
+    Public Class __n91f896a55e0fb7e0201555a4
+        Private ReadOnly _list As __n9571a7e38acef1757c493517.SharedItem
+
+        Public Sub New(ByVal list As __n9571a7e38acef1757c493517.SharedItem)
+            _list = list
+        End Sub
+
+        ''' <summary>The list's base type (1: document library).</summary>
+        Public Function __n44743630dc4ac83e8f128480() As Integer
+            Return _list.__n44743630dc4ac83e8f128480()
+        End Function
+
+        Public Function oTY9vZ() As Boolean
+            Return _list.oTY9vZ()
+        End Function
+
+        Public Function ytPx1Z() As String
+            Return _list.RpBinZ()
+        End Function
+
+        ''' <summary>The list as a folder of the tree.</summary>
+        Public Function __n146b601a6eddf6b8feebfbba() As __na01460f4534938b7c36e111a
+            Return New __na01460f4534938b7c36e111a(_list.TsD6oZ().Library)
+        End Function
+    End Class
+
+    ''' <summary>A library (or folder) of the web.</summary>
+    Public Class __na01460f4534938b7c36e111a
+        Private ReadOnly _library As Pelvera.Dockit.RemoteList
+
+        Public Sub New(ByVal library As Pelvera.Dockit.RemoteList)
+            _library = library
+        End Sub
+
+        Public Sub xvePU()
+        End Sub
+
+        ''' <summary>Its sub-folders: the stand-in's web model lists libraries, not their folders.</summary>
+        Public Function __n599eb73049ecc196fe421b37() As System.Collections.ObjectModel.ReadOnlyCollection(Of __na01460f4534938b7c36e111a)
+            Return New System.Collections.ObjectModel.ReadOnlyCollection(Of __na01460f4534938b7c36e111a)(New List(Of __na01460f4534938b7c36e111a))
+        End Function
+
+        Public Function RpBinZ() As String
+            Return _library.GetTitle()
+        End Function
+
+        ''' <summary>Whether the library stands on the web.</summary>
+        Public Function __ncaf97de34d89f8a7e0b0c006() As Boolean
+            Return _library IsNot Nothing AndAlso _library.GetID() <> Guid.Empty
+        End Function
+
+        Friend ReadOnly Property Library As Pelvera.Dockit.RemoteList
+            Get
+                Return _library
+            End Get
+        End Property
+    End Class
+
+End Namespace
+
+Namespace __n4048d5bc801d08858d6bc65e
+
+    ''' <summary>FileBrowserForm's destination tree: ImportForm's (032's SPTreeView), connected through the form's
+    ''' ClientConnection.</summary>
+    Public Class RemoteTreeView
+        Inherits DestinationTreeControl
+
+        Public Shadows Sub MqhWXZ(ByVal connection As HttpRequestManager)
+            RequestManager = connection
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace usynL
+
+    Partial Public Class BackgroundTask
+        ''' <summary>The named process starts (FileBrowserForm's name for it).</summary>
+        Public Event gIIbA(ByVal sender As Object, ByVal e As ProgressEventArgs)
+
+        Private Sub OnBrowserProcessStart(ByVal sender As Object, ByVal e As Pelvera.Windows.Application.UI.ProcessStartEventArgs) Handles MyBase.ProcessStart
+            RaiseEvent gIIbA(sender, New ProgressEventArgs(e.ProcessName, e.ProcessStartInfo))
+        End Sub
+    End Class
+
+End Namespace
