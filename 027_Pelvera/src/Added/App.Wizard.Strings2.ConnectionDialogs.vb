@@ -1,5 +1,6 @@
 ' App.Wizard.Strings2 members that the connection dialogs (Dialogs/SharePointConnectForm, PermissionsForm,
-' FileBrowserForm) call: each returns its own name as a placeholder (see App.Wizard.Strings2.vb).
+' FileBrowserForm) call: each returns its own name as a placeholder (see App.Wizard.Strings2.vb); dek, which the
+' browser's designer makes a Guid of, the empty Guid.
 Namespace App.Wizard
     Partial Friend NotInheritable Class Strings2
 
@@ -396,8 +397,9 @@ Namespace App.Wizard
         Public Shared Function [dej]() As String
             Return NameOf([dej])
         End Function
+        ''' <summary>The remote tree's view id (FileBrowserForm's designer makes a Guid of it): the empty Guid.</summary>
         Public Shared Function [dek]() As String
-            Return NameOf([dek])
+            Return Guid.Empty.ToString()
         End Function
         Public Shared Function [del]() As String
             Return NameOf([del])

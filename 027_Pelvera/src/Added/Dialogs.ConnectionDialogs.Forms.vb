@@ -1,6 +1,6 @@
 ' The connection dialogs' own members that no file holds (Dialogs/SharePointConnectForm, Dialogs/FileBrowserForm) and
 ' the permission dialog FileBrowserForm opens from its grid (ActivityExport.aa), written from their calls:
-' - SharePointConnectForm: its connection field;
+' - SharePointConnectForm: its connection field and the handler of its runner's summaries (dot, dou);
 ' - FileBrowserForm: the delegates its loaders invoke on the trees, the shell's file information (SHFILEINFO/
 '   SHGetFileInfo/DestroyIcon as ane/anf, without the shell: Mono has none – as ImportForm's), the Go work (aol: the
 '   local selection added to the task's items with the remote node's address as destination, as ImportForm adds its
@@ -16,6 +16,18 @@ Namespace Dialogs
     Partial Class SharePointConnectForm
         ''' <summary>The connection of the last OK.</summary>
         Private aby As ConnectionTypes.ClientConnection
+
+        ''' <summary>The summary the OK handler starts with the site's context: dot (a migration activity) reads the
+        ''' site's content into the folder, file, list and other names; dou its libraries' folders and files into the
+        ''' site folder and file names.</summary>
+        Private Sub SummaryTask_BackgroundTaskCompleted(ByVal sender As Object, ByVal e As ProgressEventArgs) Handles SummaryTask.BackgroundTaskCompleted
+            Select Case e.jpY74()
+                Case Strings2.dot()
+                    FetchMoveSummary(CType(e.nDYHUZ()(0), ConnectionTypes.SiteContext))
+                Case Strings2.dou()
+                    FetchMoveFolderSummary(CType(e.nDYHUZ()(0), ConnectionTypes.SiteContext))
+            End Select
+        End Sub
     End Class
 
     ''' <summary>The task's site under the names FileBrowserForm reads.</summary>

@@ -99,9 +99,9 @@ Friend NotInheritable Class DdmfP
                 result(list.Title) = 2
                 For Each item As ListItem In ListItems(context, list)
                     If list.BaseType = BaseType.DocumentLibrary Then
-                        result(ItemName(item)) = If(item.FileSystemObjectType = FileSystemObjectType.Folder, 0, 1)
+                        result(FileName(item)) = If(item.FileSystemObjectType = FileSystemObjectType.Folder, 0, 1)
                     Else
-                        result(ItemName(item)) = 3
+                        result(ItemTitle(item)) = 3
                     End If
                 Next
             Next
@@ -118,7 +118,7 @@ Friend NotInheritable Class DdmfP
             For Each list As List In SiteLists(context)
                 If list.BaseType <> BaseType.DocumentLibrary Then Continue For
                 For Each item As ListItem In ListItems(context, list)
-                    result(ItemName(item)) = If(item.FileSystemObjectType = FileSystemObjectType.Folder, 0, 1)
+                    result(FileName(item)) = If(item.FileSystemObjectType = FileSystemObjectType.Folder, 0, 1)
                 Next
             Next
         Catch ex As Exception
@@ -141,13 +141,15 @@ Friend NotInheritable Class DdmfP
         Return items
     End Function
 
-    ''' <summary>A file's or folder's name (FileLeafRef), else the item's title.</summary>
-    Private Shared Function ItemName(ByVal item As ListItem) As String
-        Dim values As Dictionary(Of String, Object) = item.FieldValues
-        Dim name As Object = Nothing
-        If values.TryGetValue("FileLeafRef", name) AndAlso name IsNot Nothing Then Return name.ToString()
-        If values.TryGetValue("Title", name) AndAlso name IsNot Nothing Then Return name.ToString()
-        Return item.Id.ToString()
+    ''' <summary>A file's or folder's name.</summary>
+    Private Shared Function FileName(ByVal item As ListItem) As String
+        Return CStr(item("FileLeafRef"))
+    End Function
+
+    ''' <summary>A list item's title, else its id.</summary>
+    Private Shared Function ItemTitle(ByVal item As ListItem) As String
+        Dim title As Object = item("Title")
+        Return If(title Is Nothing, item.Id.ToString(), title.ToString())
     End Function
 End Class
 
@@ -473,6 +475,11 @@ Namespace __n4048d5bc801d08858d6bc65e
 
         Public Shadows Sub MqhWXZ(ByVal connection As HttpRequestManager)
             RequestManager = connection
+        End Sub
+
+        ''' <summary>The enumeration level by the other version's number (its designer's 256: a library).</summary>
+        Public Shadows Sub __n28037c1f7176de1941f676c2(ByVal value As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType)
+            EnumerationLevel = RemoteTreeNodeTypes.FromNumber(CInt(value))
         End Sub
     End Class
 
