@@ -10,6 +10,14 @@ Partial Public Class WizardPageBase
         If value Then IsLoaded = False
     End Sub
 
+    ''' <summary>
+    ''' MarkDirty(True), as 027's navigator set PageSets/DocumentSourceWizard calls it where its twins call Dirty(True).
+    ''' (usynL.FormView's MarkDirty(showErrors), the recheck 015's navigators call on their FormView pages, is another.)
+    ''' </summary>
+    Public Shadows Sub MarkDirty(ByVal value As Boolean)
+        Dirty(value)
+    End Sub
+
 End Class
 
 End Namespace

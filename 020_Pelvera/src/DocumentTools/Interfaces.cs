@@ -71,6 +71,8 @@ namespace Pelvera.DocKIT
         CompleteByEvalLimit = ByEvalLimit,
         SucceededWithWarnings = CompletedWithWarnings,
         Warning = CompletedWithWarnings,
+        // 027's App/Credentials/EndPage (an evaluation that logged errors).
+        SuccessWithWarnings = CompletedWithWarnings,
         Error = Failed
     }
 }
@@ -206,7 +208,10 @@ namespace Pelvera.DocKIT.Controls
         Overwrite = 9,
         Preserve = 10,
         // The name of None in 022's other version of the update options page (AllListUpdatingWizard/UpdateOptionsView).
-        DoNotUpdate = None
+        DoNotUpdate = None,
+        // 027's page-set mapping page (App/Credentials/ImportMappingPage, its date mapping): the file system's date
+        // (the imported item's own), as FileSystem.
+        ImportedOrSystemDate = FileSystem
     }
     /// <summary>
     /// Numbers are set by hand and do not follow declaration order; new members need unused

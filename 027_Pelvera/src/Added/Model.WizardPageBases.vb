@@ -52,8 +52,9 @@ Namespace ReportData
             PageDescription = description
         End Sub
 
-        ''' <summary>The wizard that shows the page (its navigator).</summary>
+        ''' <summary>The wizard that shows the page (the navigator that shows it: its Wizard, a page set; else its Navigator).</summary>
         Protected Function GetWizard() As SourceModels.WizardHost
+            If TypeOf Wizard Is SourceModels.WizardHost Then Return DirectCast(Wizard, SourceModels.WizardHost)
             Return CType(Navigator, SourceModels.WizardHost)
         End Function
 

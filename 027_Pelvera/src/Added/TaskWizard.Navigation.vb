@@ -59,7 +59,7 @@ Namespace AppEnvironmentHost
         End Sub
 
         ''' <summary>The wizard context of the navigator's task (the pages on WizardContext read and write the task through it).</summary>
-        Public ReadOnly Property SelectedFillInfield As ApplicationHost.Document Implements SourceModels.FillInWizard.SelectedFillInfield
+        Public Overridable ReadOnly Property SelectedFillInfield As ApplicationHost.Document Implements SourceModels.FillInWizard.SelectedFillInfield
             Get
                 Dim owner As ImportModel.ITaskSettingsReceiver = TryCast(Me, ImportModel.ITaskSettingsReceiver)
                 If owner Is Nothing OrElse owner.Tasksettings Is Nothing Then Return Nothing

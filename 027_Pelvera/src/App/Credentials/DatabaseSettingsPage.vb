@@ -113,7 +113,7 @@ Partial Friend Class DatabaseSettingsPage
 
 
         ' This is Nothing if no connection run has completed.
-        CType(__ndb357d044f04aac42e76b9f8(), ActivityExport.ProjectSettings).hco = connection
+        CType(__ndb357d044f04aac42e76b9f8(), ActivityExport.ProjectSettings).Pending = connection
 
         CType(Me.ParentForm, Global.App.Wizard.WizardForm).kty92Z = Me.IS4YAZ
 

@@ -280,13 +280,13 @@ Partial Friend Class ImportMappingPage
 				loader.SetBusy(True)
 
 				' Each subfolder of the mappings folder is one profile, listed by folder name.
-				If IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.MappingsFolder) Then
-					Dim entries As String() = IO.Directory.GetDirectories(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.MappingsFolder)
+				If System.IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.MappingsFolder) Then
+					Dim entries As String() = System.IO.Directory.GetDirectories(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.MappingsFolder)
 					MappingComboBox.Items.Clear()
 					If entries.Length > 0 Then
 						Dim folderPath As String
 						For Each folderPath In entries
-							Dim folderInfo As IO.DirectoryInfo = New IO.DirectoryInfo(folderPath)
+							Dim folderInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(folderPath)
 							MappingComboBox.Items.Add(folderInfo.Name)
 						Next
 						' If the default mapping is absent, FindStringExact gives -1 and the
@@ -297,7 +297,7 @@ Partial Friend Class ImportMappingPage
 
 				' Creates and saves the default and date mappings when the folder or either entry
 				' is missing, then adds them to the list so they are always offered.
-				If Not (IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.MappingsFolder) = True) Or (MappingComboBox.Items.Contains(Strings2.DefaultMappingName) = False) Or (MappingComboBox.Items.Contains(Strings2.DateMappingName) = False) Then
+				If Not (System.IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.MappingsFolder) = True) Or (MappingComboBox.Items.Contains(Strings2.DefaultMappingName) = False) Or (MappingComboBox.Items.Contains(Strings2.DateMappingName) = False) Then
 					Try
 						If MappingComboBox.Items.Contains(Strings2.DefaultMappingName) = False Then
 							currentMapping = Pelvera.DocKIT.Controls.MappingSettings.Open(Strings2.DefaultMappingName)
@@ -363,12 +363,12 @@ Partial Friend Class ImportMappingPage
 				SecondRowComboBox.Items.Clear()
 				SecondRowComboBox.Items.Add(Strings2.NoneItemText)
 
-				If IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.DateListsFolder) Then
-					Dim entries As String() = IO.Directory.GetFiles(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.DateListsFolder)
+				If System.IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.DateListsFolder) Then
+					Dim entries As String() = System.IO.Directory.GetFiles(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.DateListsFolder)
 					If entries.Length > 0 Then
 						Dim filePath As String
 						For Each filePath In entries
-							Dim fileInfo As IO.FileInfo = New IO.FileInfo(filePath)
+							Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo(filePath)
 							' Replace removes every occurrence of the extension text in the name,
 							' not only a trailing one.
 							DateComboBox.Items.Add(fileInfo.Name.Replace(Strings2.ListFileExtension, ""))
@@ -376,23 +376,23 @@ Partial Friend Class ImportMappingPage
 					End If
 				End If
 
-				If IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.NameListsFolder) Then
-					Dim entries As String() = IO.Directory.GetFiles(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.NameListsFolder)
+				If System.IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.NameListsFolder) Then
+					Dim entries As String() = System.IO.Directory.GetFiles(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.NameListsFolder)
 					If entries.Length > 0 Then
 						Dim filePath As String
 						For Each filePath In entries
-							Dim fileInfo As IO.FileInfo = New IO.FileInfo(filePath)
+							Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo(filePath)
 							NameComboBox.Items.Add(fileInfo.Name.Replace(Strings2.ListFileExtension, ""))
 						Next
 					End If
 				End If
 
-				If IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.FolderListsFolder) Then
-					Dim entries As String() = IO.Directory.GetFiles(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.FolderListsFolder)
+				If System.IO.Directory.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.FolderListsFolder) Then
+					Dim entries As String() = System.IO.Directory.GetFiles(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.FolderListsFolder)
 					If entries.Length > 0 Then
 						Dim filePath As String
 						For Each filePath In entries
-							Dim fileInfo As IO.FileInfo = New IO.FileInfo(filePath)
+							Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo(filePath)
 							FolderComboBox.Items.Add(fileInfo.Name.Replace(Strings2.ListFileExtension, ""))
 						Next
 					End If
@@ -530,7 +530,7 @@ Partial Friend Class ImportMappingPage
 		Dim secondColumn As String = SecondRowComboBox.Text
 		Dim firstColumn As String = FirstRowComboBox.Text
 
-		Dim settingsDialog As New ActivityExport.CredentialForm(True)
+		Dim settingsDialog As New MappingWizard.MappingWizardForm(True)
 		settingsDialog.ShowDialog(Me)
 		loader.Run(Me, Strings2.LoadMappingsTaskName, Nothing)
 		loader.Run(Me, Strings2.LoadListsTaskName, Nothing)
@@ -578,7 +578,7 @@ Partial Friend Class ImportMappingPage
 		Dim mappingData As System.Data.DataSet = currentMapping.GetMappingData()
 		' Preview is offered only when the mapping file exists and its data has at least one
 		' table. The settings are reopened on every selection change.
-		PreviewButton.Visible = (IO.File.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.MappingFolderPrefix & mappingName & Strings2.MappingFileName) And mappingData.Tables.Count > 0)
+		PreviewButton.Visible = (System.IO.File.Exists(ApplicationHost.AppDirectories.GetDataFolder() & Strings2.MappingFolderPrefix & mappingName & Strings2.MappingFileName) And mappingData.Tables.Count > 0)
 		IsModified = True
 	End Sub
 

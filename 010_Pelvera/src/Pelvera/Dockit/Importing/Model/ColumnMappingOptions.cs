@@ -11,6 +11,9 @@ namespace Pelvera.Dockit.Importing.Model
 		// 027's metadata column-mapping page (Wizard/Pages/ColumnMappingPage): the task's own mapped columns, by name.
 		DefaultColumnName = UseDefault,
 		// 027's App/Scheduling/ColumnMappingView: the rows of the task's named template, read with the metadata file.
-		ColumnsViaFileLocation = UseMappingTemplate
+		ColumnsViaFileLocation = UseMappingTemplate,
+		// 027's page-set mapping page (App/Credentials/ImportMappingPage): the default mapping by name, a named one by position.
+		ByName = UseDefault,
+		ByPosition = UseMappingTemplate
 	}
 }

@@ -11,6 +11,10 @@ namespace Pelvera.Dockit.Importing.Model
 		Yes = ImportAll,
 		No = DoNotImport,
 		// 027's metadata column-mapping page (Wizard/Pages/ColumnMappingPage): the selected columns of the metadata file.
-		MetadataFile = ImportSelected
+		MetadataFile = ImportSelected,
+		// 027's page-set mapping page (App/Credentials/ImportMappingPage): its standard and advanced metadata modes,
+		// kept on the wizard context (values of their own; no setting of this model takes them).
+		Static = 5,
+		Dynamic = 6
 	}
 }

@@ -94,6 +94,8 @@ Namespace Pelvera.Windows.Application.UI
         SingleThreadedApartment = CreateNewThreadEverytime
         ' 027's App/Credentials ImportSourcePage loads its source file so, the status dialog shown (a new thread).
         WithWaitDialog = CreateNewThreadEverytime
+        ' 027's App/Credentials/DatabaseSettingsPage runs its connection so, its status shown (a new thread).
+        IndicationLabel = CreateNewThreadEverytime
     End Enum
 
 End Namespace

@@ -1,0 +1,203 @@
+' What App/Credentials/DatabaseSettingsPage (the second page of the page set PageSets/DocumentSourceWizard's
+' ContactPageSet; its twin in the task wizard's MainTaskPage is App/Filters/WebProfilePage: a location, the default
+' account or a stored profile with its password) calls under hashed names and no file holds, joined to what the twin
+' reads and writes at the same places. Hashed names are kept as written (nothing decoded).
+' - settings (ActivityExport.ProjectSettings: the page set, which holds the opened connection as MainTaskPage holds the
+'   opened web) and its b1HBpZ() = the site of the set's task (010 SiteDetails), whose four setters are the twin's
+'   writes: location = URL, default account = UseCurrentlyLoggedOnUser, profile = DomainUserName, protected (password
+'   kept in the profile store) = SaveCredentials; the page's half that sets settings (UpdateView) is in no file:
+'   written here, with the profile list and the site's values shown;
+' - __ndb357d044f04aac42e76b9f8() = GetWizard(); the base's __n7bd23336528e190ce2b46b27 = SetDirty (as
+'   App/Scheduling/CheckInOptionsPanel's); mT6SnZ = the validation mark cleared; IS4YAZ = the chosen account's
+'   credentials (the default account's, or the profile's name and password), handed to the form as the twin hands
+'   TaskWizardForm.Credential (App.Wizard.WizardForm.kty92Z = TaskWizardForm's Credential); iWyZo = the last connection
+'   run's message (its error, else its warning);
+' - ProfileStore: __n64860a891997523dc3945f89 = ContainsUser, __n0b651af0cda3c043356d4578 = UpdatePassword, qnUIxZ =
+'   AddUser, __n9326507cb5b36068b7c4efee = GetUserNames (016's profile store);
+' - __ncc4788e0565f8959b622c539.DatabaseConnection: __nf0aee4889e3db025d72c081c(source, credentials) creates it,
+'   __n68aed4600cc9c8d162cf71fc opens it: a source location that is no folder or file is refused (ApplicationException,
+'   the page's warning); Pelvera.DocKIT.Importing.FRXSASpaTOH = the source (its location). The page never sets its
+'   source (its half that would is in no file), so a run is refused with that warning.
+Imports System.Runtime.CompilerServices
+
+Namespace __ncc4788e0565f8959b622c539
+
+    Partial Public Class DatabaseConnection
+        Implements IDisposable
+
+        Private _source As Pelvera.DocKIT.Importing.FRXSASpaTOH
+        Private _credentials As Net.ICredentials
+
+        Public Shared Function __nf0aee4889e3db025d72c081c(ByVal source As Pelvera.DocKIT.Importing.FRXSASpaTOH, ByVal credentials As Net.ICredentials) As DatabaseConnection
+            Return New DatabaseConnection With {._source = source, ._credentials = credentials}
+        End Function
+
+        ''' <summary>Opens the connection: its source must be a folder or file that is there.</summary>
+        Public Sub __n68aed4600cc9c8d162cf71fc()
+            Dim location As String = If(_source Is Nothing, String.Empty, _source.Location)
+            If Not (System.IO.Directory.Exists(location) OrElse System.IO.File.Exists(location)) Then
+                Throw New ApplicationException(location)
+            End If
+        End Sub
+
+        Public ReadOnly Property Credentials As Net.ICredentials
+            Get
+                Return _credentials
+            End Get
+        End Property
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _source = Nothing
+            _credentials = Nothing
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace Pelvera.Dockit.Importing
+
+    ''' <summary>An import's source location.</summary>
+    Public Class FRXSASpaTOH
+        Public Property Location As String = String.Empty
+    End Class
+
+End Namespace
+
+Namespace App.Wizard
+
+    ''' <summary>The wizard form a page hands the chosen account's credentials to.</summary>
+    Public Interface WizardForm
+        Property kty92Z As Net.ICredentials
+    End Interface
+
+End Namespace
+
+Namespace TaskWizard
+
+    Partial Friend Class TaskWizardForm
+        Implements Global.App.Wizard.WizardForm
+
+        Private Property kty92Z As Net.ICredentials Implements Global.App.Wizard.WizardForm.kty92Z
+            Get
+                Return Credential
+            End Get
+            Set(ByVal value As Net.ICredentials)
+                Credential = value
+            End Set
+        End Property
+    End Class
+
+End Namespace
+
+Namespace ReportData
+
+    Partial Public Class WizardPageBase
+
+        ''' <summary>Marks the page changed or unchanged (SetDirty).</summary>
+        Protected Sub __n7bd23336528e190ce2b46b27(ByVal value As Boolean)
+            SetDirty(value)
+        End Sub
+
+    End Class
+
+End Namespace
+
+Namespace ApplicationHost
+
+    Partial Public Class ProfileStore
+
+        Public Shared Function __n64860a891997523dc3945f89(ByVal userName As String) As Boolean
+            Return ContainsUser(userName)
+        End Function
+
+        Public Shared Function __n0b651af0cda3c043356d4578(ByVal userName As String, ByVal password As String) As Boolean
+            Return UpdatePassword(userName, password)
+        End Function
+
+        Public Shared Function qnUIxZ(ByVal userName As String, ByVal password As String) As Boolean
+            Return AddUser(userName, password)
+        End Function
+
+        Public Shared Function __n9326507cb5b36068b7c4efee() As String()
+            Return GetUserNames()
+        End Function
+
+    End Class
+
+End Namespace
+
+Namespace App.Credentials
+
+    Friend Module DatabaseSettingsSite
+
+        ''' <summary>The site of the page set's task.</summary>
+        <Extension()>
+        Friend Function b1HBpZ(ByVal settings As ActivityExport.ProjectSettings) As Pelvera.Dockit.Importing.Model.SiteDetails
+            Return DirectCast(settings, SourceModels.WizardHost).GetContext().Task.Site
+        End Function
+
+        <Extension()>
+        Friend Sub __n05a32c7c0e3001047d17dadf(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal location As String)
+            site.URL = location
+        End Sub
+
+        <Extension()>
+        Friend Sub xiDsF(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal useDefault As Boolean)
+            site.UseCurrentlyLoggedOnUser = useDefault
+        End Sub
+
+        <Extension()>
+        Friend Sub __n719686ca45beaa95579293fc(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal profileName As String)
+            site.DomainUserName = profileName
+        End Sub
+
+        <Extension()>
+        Friend Sub __na82d5fee241cf9494a939147(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal isProtected As Boolean)
+            site.SaveCredentials = isProtected
+        End Sub
+
+    End Module
+
+    Partial Friend Class DatabaseSettingsPage
+
+        ''' <summary>The page set's site values: the default account or a profile, and the location.</summary>
+        Public Overrides Sub UpdateView()
+            MyBase.UpdateView()
+            settings = CType(__ndb357d044f04aac42e76b9f8(), ActivityExport.ProjectSettings)
+            LoadProfiles()
+            Dim site As Pelvera.Dockit.Importing.Model.SiteDetails = settings.b1HBpZ()
+            useDefaultRadioButton.Checked = site.UseCurrentlyLoggedOnUser
+            useProfileRadioButton.Checked = Not site.UseCurrentlyLoggedOnUser
+            SelectItem(ProfileComboBox, site.DomainUserName)
+            ProtectCheckBox.Checked = site.SaveCredentials
+            locationTextBox.Text = site.URL
+        End Sub
+
+        Private Function __ndb357d044f04aac42e76b9f8() As SourceModels.WizardHost
+            Return GetWizard()
+        End Function
+
+        ''' <summary>Clears the page's validation mark (a changed choice is checked again).</summary>
+        Private Sub mT6SnZ()
+            ClearValidationError()
+        End Sub
+
+        ''' <summary>The chosen account's credentials: the default account's, or the profile's name and password.</summary>
+        Private ReadOnly Property IS4YAZ As Net.ICredentials
+            Get
+                If useDefaultRadioButton.Checked Then Return Net.CredentialCache.DefaultCredentials
+                Return New Net.NetworkCredential(Trim(ProfileComboBox.Text), passwordTextBox.Text)
+            End Get
+        End Property
+
+        ''' <summary>The last connection run's message: its error, else its warning.</summary>
+        Private ReadOnly Property iWyZo As String
+            Get
+                If errorMessage <> String.Empty Then Return errorMessage
+                Return warningMessage
+            End Get
+        End Property
+
+    End Class
+
+End Namespace

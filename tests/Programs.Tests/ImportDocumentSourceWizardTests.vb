@@ -1,0 +1,84 @@
+Imports Pelvera.Dockit.Importing.Model
+Imports Pelvera.Windows.Application.Logging
+
+''' <summary>
+''' The other version's navigator set (PageSets/DocumentSourceWizard) on a saved task's wizard context: no start of the
+''' program creates it, so its page set is shown in a panel as the task wizard form shows its twin navigators, and
+''' walked page by page (Next, Finish on the last); what the pages wrote is read back from the context and its task.
+''' </summary>
+Public Class ImportDocumentSourceWizardTests
+    Implements IDisposable
+
+    Private Const TaskType As String = "SourceSharePointWorkspace"
+    Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "page-sets-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _metadataFile As String
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(_root, "log"))
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(_root, "data"))
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = Path.Combine(_root, "log")
+        _metadataFile = Path.Combine(_root, "metadata.csv")
+        File.WriteAllText(_metadataFile, "Name,Title" & vbCrLf & "report.txt,Report" & vbCrLf)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
+        Try
+            Directory.Delete(_root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    Private Shared Function Find(ByVal parent As Control, ByVal name As String) As Control
+        Dim found As Control() = parent.Controls.Find(name, True)
+        Return If(found.Length = 0, Nothing, found(0))
+    End Function
+
+    ''' <summary>
+    ''' SummaryPageSet: the mapping page (ImportMappingPage, from a drop) writes the chosen mapping template – a named one
+    ''' by position – into the task; the settings page (ContextPage) the task's name; the end page the activity folder.
+    ''' </summary>
+    <Fact>
+    Public Sub SummaryPageSetWritesTheChosenMappingAndNameIntoTheTask()
+        Dim task As New ImportModel.ContentSource(String.Empty, TaskType)
+        task.TaskName = "Invoices"
+        task.MetadataFileName = _metadataFile.ToLower()
+        task.Save()
+        task = New ImportModel.ContentSource("Invoices", TaskType)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "Invoices", .TaskType = TaskType, .ApplicationPath = _root}
+        Dim pageSet As New PageSets.SummaryPageSet(task.WizardContext)
+        Dim pages As New List(Of String)
+
+        Using host As New Form()
+            Dim panel As New Panel With {.Dock = DockStyle.Fill}
+            host.Controls.Add(panel)
+            host.Show()
+            pageSet.Initialize()
+            pageSet.SetWizardBaseObject(session)
+            pageSet.PopulatePageContainerPanelControls(panel)
+            Do
+                Dim page As Control = pageSet.CurrentPage
+                pages.Add(page.GetType().Name)
+                Application.DoEvents()
+                Select Case page.GetType().Name
+                    Case "ImportMappingPage"
+                        Dim mappings As ComboBox = CType(page, App.Credentials.ImportMappingPage).MappingComboBox
+                        mappings.SelectedIndex = mappings.FindStringExact(App.Wizard.Strings2.DateMappingName())
+                    Case "ContextPage"
+                        Find(page, "TaskNameBox").Text = "Contoso invoices"
+                End Select
+                If pages.Count = pageSet.PageCount Then Exit Do
+                Assert.True(pageSet.Navigate(Pelvera.DocKIT.PageNavigation.Next), page.GetType().Name & " did not let the wizard on")
+            Loop
+            Assert.True(pageSet.Navigate(Pelvera.DocKIT.PageNavigation.Finish))
+        End Using
+
+        Assert.Equal(New String() {"DescriptionDialog", "CredentialsPage", "FillInFieldPage", "ImportMappingPage", "CheckOutOptionsPage",
+                                   "MappingPage", "ContextPage", "EndPage"}, pages)
+        Assert.Equal(App.Wizard.Strings2.DateMappingName(), task.Metadata.TemplateName)
+        Assert.Equal(ColumnMappingOptions.ByPosition, task.WizardContext.GetMappingOptions().GetColumnMapping())
+        Assert.Equal("Contoso invoices", task.TaskName)
+    End Sub
+
+End Class
