@@ -37,7 +37,7 @@ Public Class ImportDocumentSourceWizardTests
 
     ''' <summary>
     ''' SummaryPageSet: the mapping page (ImportMappingPage, from a drop) writes the chosen mapping template – a named one
-    ''' by position – into the task; the settings page (ContextPage) the task's name; the end page the activity folder.
+    ''' by position – into the task; the settings page (ContextPage) the task's name.
     ''' </summary>
     <Fact>
     Public Sub SummaryPageSetWritesTheChosenMappingAndNameIntoTheTask()
@@ -54,7 +54,9 @@ Public Class ImportDocumentSourceWizardTests
             Dim panel As New Panel With {.Dock = DockStyle.Fill}
             host.Controls.Add(panel)
             host.Show()
+            ' As the task wizard form hands its twin navigators their task after Initialize.
             pageSet.Initialize()
+            pageSet.Owner = task.WizardContext
             pageSet.SetWizardBaseObject(session)
             pageSet.PopulatePageContainerPanelControls(panel)
             Do
