@@ -1,7 +1,7 @@
 ' The connection dialogs' own members that no file holds (Dialogs/SharePointConnectForm, Dialogs/FileBrowserForm) and
 ' the permission dialog FileBrowserForm opens from its grid (ActivityExport.aa), written from their calls:
 ' - SharePointConnectForm: its connection field and the handler of its runner's summaries (dot, dou);
-' - FileBrowserForm: the delegates its loaders invoke on the trees, the shell's file information (SHFILEINFO/
+' - FileBrowserForm: the connection it holds as ActivityExport.ProjectSettings (its site), the delegates its loaders invoke on the trees, the shell's file information (SHFILEINFO/
 '   SHGetFileInfo/DestroyIcon as ane/anf, without the shell: Mono has none – as ImportForm's), the Go work (aol: the
 '   local selection added to the task's items with the remote node's address as destination, as ImportForm adds its
 '   selection), the task's site under the names it reads (provider, URL);
@@ -46,6 +46,16 @@ Namespace Dialogs
     End Module
 
     Partial Class FileBrowserForm
+
+        ''' <summary>The connection the form holds (ActivityExport.ProjectSettings, as the page sets hold theirs): its site.</summary>
+        Public Property Pending As __ncc4788e0565f8959b622c539.DatabaseConnection Implements ActivityExport.ProjectSettings.Pending
+            Get
+                Return shareDirectory
+            End Get
+            Set(value As __ncc4788e0565f8959b622c539.DatabaseConnection)
+                shareDirectory = value
+            End Set
+        End Property
 
         Private Delegate Sub ClearNodesDelegate()
         Private Delegate Function AddNodeDelegate(ByVal node As TreeNode) As Integer

@@ -13,9 +13,9 @@
 ' - SourceModels.WizardContext(name, address): the permission dialog's target list (the name shown, the list's address
 '   <web URL>/<list name>); its items (a task context's items to import, FileBrowserForm's grid) and its task's site;
 ' - FileBrowserForm's remote tree (__n4048d5bc801d08858d6bc65e.RemoteTreeView, the destination tree of ImportForm,
-'   DestinationTreeControl, over the dialog's connection) and its site (DatabaseConnection: the connected web, its
-'   libraries, a library by URL), ActivityExport.ProjectSettings and SourceModels.__nfeef056d8539f510519c45c4 (the
-'   form's marker contracts: the form implements no member of them).
+'   DestinationTreeControl, over the dialog's connection) and its site (DatabaseConnection – Partial, DatabaseSettingsPage's
+'   connection – of a connected web: its libraries, a library by URL), SourceModels.__nfeef056d8539f510519c45c4 (the
+'   form's marker contract: the form implements no member of it).
 Imports System.Net
 Imports System.Runtime.CompilerServices
 Imports Microsoft.SharePoint.Client
@@ -352,10 +352,6 @@ End Namespace
 
 Namespace ActivityExport
 
-    ''' <summary>FileBrowserForm's contract (the form implements none of its members).</summary>
-    Public Interface ProjectSettings
-    End Interface
-
     Partial Public NotInheritable Class bs
         Private Sub New()
         End Sub
@@ -370,16 +366,15 @@ End Namespace
 
 Namespace __ncc4788e0565f8959b622c539
 
-    ''' <summary>FileBrowserForm's site: the connected destination web (ImportForm's SiteDataResult) with the credentials
-    ''' the form connects its remote tree with.</summary>
-    Public Class DatabaseConnection
-        Private ReadOnly _web As __n9571a7e38acef1757c493517.SiteDataResult
-        Private ReadOnly _credentials As ICredentials
+    ''' <summary>The connection as FileBrowserForm holds it (its site): a connected destination web (ImportForm's
+    ''' SiteDataResult) with the credentials the form connects its remote tree with.</summary>
+    Partial Public Class DatabaseConnection
+        Private _web As __n9571a7e38acef1757c493517.SiteDataResult
 
-        Public Sub New(ByVal web As SPWeb, ByVal credentials As ICredentials)
-            _web = New __n9571a7e38acef1757c493517.SiteDataResult(web)
-            _credentials = credentials
-        End Sub
+        ''' <summary>The connection of a connected web.</summary>
+        Public Shared Function ForWeb(ByVal web As SPWeb, ByVal credentials As ICredentials) As DatabaseConnection
+            Return New DatabaseConnection With {._web = New __n9571a7e38acef1757c493517.SiteDataResult(web), ._credentials = credentials}
+        End Function
 
         ''' <summary>The credentials of the site's connection.</summary>
         Public ReadOnly Property hSw5eZ As ICredentials
