@@ -20,7 +20,7 @@ Namespace Retention
         Private Sub ShowTaskActivityLog()
             If TaskHistoryGridView.CurrentRow IsNot Nothing AndAlso TaskHistoryGridView.CurrentRow.Tag IsNot Nothing Then
                 ShowCurrentTaskDetails()
-                LoadActivityLogViewerDialog(Me, New ActivityLogFile(CStr(TaskHistoryGridView.CurrentRow.Tag)))
+                LoadActivityLogViewerDialog(Me, New ActivityReports.ActivityLogReport(TaskName, TaskType, CStr(TaskHistoryGridView.CurrentRow.Tag)))
             End If
         End Sub
 

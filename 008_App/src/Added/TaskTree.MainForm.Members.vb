@@ -72,7 +72,7 @@ Namespace TaskTree
             ' The view-activity-log command opens the selected run's activity dialog, as the history window's twin
             ' command does (Retention.TaskHistoryForm.DoCommand).
             If command = ResourceStrings.ActivityLogCommand() Then
-                If TaskHistoryGridView.CurrentRow IsNot Nothing Then LoadActivityLogViewerDialog(Me, New ActivityLogFile(ActivityLogPath))
+                If TaskHistoryGridView.CurrentRow IsNot Nothing Then LoadActivityLogViewerDialog(Me, New ActivityReports.ActivityLogReport(TaskName, TaskType, ActivityLogPath))
                 Return
             End If
             Try

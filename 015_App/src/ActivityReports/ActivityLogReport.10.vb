@@ -281,7 +281,7 @@ Partial Public Class ActivityLogReport
         Dim exportPhysical As Boolean = False
 
         Try
-            Dim dataStore As New EvriBex.ListDataStore("", "", "", Nothing, Nothing, False, False, "")
+            Dim dataStore As New ListExport.ListExporter("", "", "", Nothing, Nothing, False, False, "")
             If File.Exists(settingsFile) Then
                 dataStore.StoreDataSet.ReadXml(settingsFile)
                 Dim settingsTable As DataTable = dataStore.StoreDataSet.Tables(ReportStrings.cwi)

@@ -190,19 +190,19 @@ Partial Public Class ActivityLogReport
         AppEnvironment.NativeHandles.ResizeColumns(dgvview)
     End Sub
 
-    Private Sub AddTreeColumn(ByVal dataView As ExportControls.ContentTree, ByVal columnName As String, ByVal columnHeader As String, ByVal type As Type, Optional ByVal visibility As Boolean = True)
+    Private Sub AddTreeColumn(ByVal dataView As ExportControls.ContentTree, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type, Optional ByVal visibility As Boolean = True)
         ' Invoke returns the new column index as Object, hence CInt.
         Dim intColumnIndex As Integer = CInt(dataView.Invoke(New AddColumnDelegate(AddressOf dataView.Columns.Add), columnName, columnHeader))
         dataView.Columns.Item(intColumnIndex).ValueType = type
         dataView.Columns.Item(intColumnIndex).Visible = visibility
     End Sub
 
-    Private Sub AddGridColumn(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As Type)
+    Private Sub AddGridColumn(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
         Dim index As Integer = CInt(dataGrid.Invoke(New AddColumnDelegate(AddressOf dataGrid.Columns.Add), columnName, columnHeader))
         dataGrid.Columns.Item(index).ValueType = type
     End Sub
 
-    Private Sub AddLinkColumn(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As Type)
+    Private Sub AddLinkColumn(ByVal dataGrid As DataGridView, ByVal columnName As String, ByVal columnHeader As String, ByVal type As System.Type)
         Dim linkColumn As New DataGridViewLinkColumn
         linkColumn.Name = columnName
         linkColumn.HeaderText = columnHeader
@@ -218,7 +218,7 @@ Partial Public Class ActivityLogReport
             If e.Url.AbsolutePath = ReportStrings.ItemsToExportPath() OrElse e.Url.AbsolutePath = ReportStrings.ItemsToExportPathAlt() Then
                 ' Cancelling keeps the browser on the report page. The link only opens a dialog.
                 e.Cancel = True
-                Dim searchForm As New SearchResultsUI.PreviewDialog()
+                Dim searchForm As New ItemImport.PagedExportForm()
                 ' The settings come from the activity log folder. The metadata and batch links
                 ' read them from the protocol log folder instead.
                 newsettings = TaskSettings.Open(Me.TaskName, Me.TaskType, ActivityLogPath + ReportStrings.TaskSettingsFileName())
@@ -239,7 +239,7 @@ Partial Public Class ActivityLogReport
             ElseIf e.Url.AbsolutePath = ReportStrings.MetadataPath() OrElse _
             e.Url.AbsolutePath = ReportStrings.MetadataPathAlt() Then
                 e.Cancel = True
-                Dim searchForm As New SearchResultsUI.PreviewDialog()
+                Dim searchForm As New ItemImport.PagedExportForm()
                 newsettings = TaskSettings.Open(Me.TaskName, Me.TaskType, AppEnvironment.AppPaths.GetProtocolLogFolder())
                 newsettings.LoadSettings(True)
                 ' Nothing happens when the metadata folder does not exist.
@@ -249,7 +249,7 @@ Partial Public Class ActivityLogReport
             ElseIf e.Url.AbsolutePath = ReportStrings.BatchFilePath() OrElse _
             e.Url.AbsolutePath = ReportStrings.BatchFilePathAlt() Then
                 e.Cancel = True
-                Dim searchForm As New SearchResultsUI.PreviewDialog()
+                Dim searchForm As New ItemImport.PagedExportForm()
                 newsettings = TaskSettings.Open(Me.TaskName, Me.TaskType, AppEnvironment.AppPaths.GetProtocolLogFolder())
                 newsettings.LoadSettings(True)
                 If IO.File.Exists(newsettings.BatchOptions.BatchFileName) Then
@@ -267,7 +267,7 @@ Partial Public Class ActivityLogReport
             ElseIf e.Url.AbsolutePath = ReportStrings.SessionPath() OrElse _
             e.Url.AbsolutePath = ReportStrings.SessionPathAlt() Then
                 e.Cancel = True
-                Using targetFile As New SearchResultsUI.SessionState(String.Empty)
+                Using targetFile As New ItemImport.PreviewDialog(String.Empty)
                     targetFile.ShowDialog(Me.HostView)
                 End Using
             End If
@@ -397,7 +397,7 @@ Partial Public Class ActivityLogReport
                 processStatusUpdater1.UpdateStatus(ReportStrings.HtmlExportProgressText(), 0)
                 ' The HTML export reads the settings file from the activity log folder and uses
                 ' the report browser.
-                Dim htmlExporter As New HtmlReportExporter(Me.TaskName, Me.TaskType, DirectCast(Me.HostView.ContentView, WebBrowser), Me.ActivityLogPath + ReportStrings.TaskSettingsFileName(), True)
+                Dim htmlExporter As New App.ImportOptions.ExportReport(Me.TaskName, Me.TaskType, DirectCast(Me.HostView.ContentView, WebBrowser), Me.ActivityLogPath + ReportStrings.TaskSettingsFileName(), True)
                 htmlExporter.FileName = fileName.Replace(ReportStrings.ExcelFileExtension(), ReportStrings.HtmlFileExtension())
                 htmlExporter.Export()
             End If

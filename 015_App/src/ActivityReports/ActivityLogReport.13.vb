@@ -251,7 +251,7 @@ Partial Public Class ActivityLogReport
     End Sub
 
 
-    Private WithEvents processStatusUpdater1 As StatusUpdater
+    Private WithEvents processStatusUpdater1 As StatusUpdater = New StatusUpdater(False)
 
     ''' <summary>
     ''' The completion is dispatched on its command text. A detail load starts the export of the row

@@ -15,7 +15,6 @@ Namespace ActivityReports
 
             Implements IDisposable
 
-            Private disposedValue As Boolean
             Private report As ActivityLogReport
             Private totalRows As Long
             Private writer As OpenXmlWriter
@@ -28,7 +27,7 @@ Namespace ActivityReports
             ''' <summary>
             ''' Function is Called when the wizard prepare to get started.
             ''' </summary>
-            Public Sub OnPrepare()
+            Public Sub OnPrepare() Implements ReportWriter.OnPrepare
                 ' The order of this list sets the column order of the sheet. Row values must be
                 ' given in the same order, and must leave out the FilePath value whenever that
                 ' column is left out.
@@ -52,7 +51,7 @@ Namespace ActivityReports
 
             End Sub
 
-            Public ReadOnly Property ProcessText As String
+            Public ReadOnly Property ProcessText As String Implements ReportWriter.ProcessText
                 Get
 
                 End Get
@@ -78,7 +77,7 @@ Namespace ActivityReports
             ''' </summary>
             ''' <value>Total count from all pages</value>
             ''' <returns>Total count</returns>
-            Public Property TotalRowCount As Long
+            Public Property TotalRowCount As Long Implements ReportWriter.TotalRowCount
                 Set(ByVal value As Long)
                     totalRows = value
                 End Set
@@ -88,25 +87,25 @@ Namespace ActivityReports
             End Property
 
 
-            Public ReadOnly Property PageRowCount As Long
+            Public ReadOnly Property PageRowCount As Long Implements ReportWriter.PageRowCount
                 Get
                     Return pageRows
                 End Get
             End Property
 
-            Public Sub OnPrepareTreeView()
+            Public Sub OnPrepareTreeView() Implements ReportWriter.OnPrepareTreeView
 
             End Sub
 
-            Public Sub AddTreeGridRow(ByVal values() As Object, Optional ByVal isHeader As Boolean = False, Optional ByVal isLinkRow As Boolean = False, Optional ByVal isError As Boolean = False, Optional ByVal linkColumnIndex As Integer = 2, Optional ByVal isFilePathExceedsMaxLimit As Boolean = False, Optional ByVal index As Integer = 0, Optional ByVal level As String = "")
+            Public Sub AddTreeGridRow(ByVal values() As Object, Optional ByVal isHeader As Boolean = False, Optional ByVal isLinkRow As Boolean = False, Optional ByVal isError As Boolean = False, Optional ByVal linkColumnIndex As Integer = 2, Optional ByVal isFilePathExceedsMaxLimit As Boolean = False, Optional ByVal index As Integer = 0, Optional ByVal level As String = "") Implements ReportWriter.AddTreeGridRow
 
             End Sub
 
-            Public Sub AddTreeRootRow(ByVal ConnectionString As String, ByVal FolderProcessedPath As String)
+            Public Sub AddTreeRootRow(ByVal ConnectionString As String, ByVal FolderProcessedPath As String) Implements ReportWriter.AddTreeRootRow
 
             End Sub
 
-            Public Sub AddSubNode()
+            Public Sub AddSubNode() Implements ReportWriter.AddSubNode
 
             End Sub
         End Class

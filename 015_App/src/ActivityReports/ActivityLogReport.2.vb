@@ -85,7 +85,7 @@ Partial Public Class ActivityLogReport
     ''' folder.
     ''' </summary>
     Private Sub WriteReportBody(ByVal pageView As ReportWriter)
-        Dim api As DataAccess.ListDataStore = Nothing
+        Dim api As ListExport.ListExporter = Nothing
         Dim siteActivitiesLoaded As Boolean = False
         Dim totalUniqueUserCount As Integer = 0
         Dim totalCount As Integer = 0
@@ -114,7 +114,7 @@ Partial Public Class ActivityLogReport
             Try
                 ' The store is built with empty connection values. Here it only holds the data
                 ' sets read from disk below.
-                api = New DataAccess.ListDataStore("", "", "", Nothing, SPAuthenticationMode.Claims, True, False, "")
+                api = New ListExport.ListExporter("", "", "", Nothing, SPAuthenticationMode.Claims, True, False, "")
                 Dim siteActivitiesDataSetFilePath As String = String.Concat(ActivityLogPath, ReportStrings.cwh())
                 Dim folderStatsDataSetFilePath As String = String.Concat(ActivityLogPath, ReportStrings.dab())
                 ' Without the site activities file, siteActivitiesLoaded stays False and the

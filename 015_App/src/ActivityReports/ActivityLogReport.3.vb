@@ -17,7 +17,7 @@ Namespace ActivityReports
             ' This becomes True only when the list view file exists and its ReadXml succeeds. A
             ' missing log file does not block the report.
             Dim bSuccess As Boolean = False
-            Dim sharepointDatabase As EvriBex.ListDataStore = Nothing
+            Dim sharepointDatabase As ListExport.ListExporter = Nothing
 
             Try
                 printer.OnPrepare()
@@ -27,7 +27,7 @@ Namespace ActivityReports
                 Try
                     ' Only the datasets read from disk are used, so the store is built with empty
                     ' connection values.
-                    sharepointDatabase = New EvriBex.ListDataStore(String.Empty, String.Empty, String.Empty, Nothing, SPAuthenticationMode.Default, False, False, String.Empty)
+                    sharepointDatabase = New ListExport.ListExporter(String.Empty, String.Empty, String.Empty, Nothing, SPAuthenticationMode.Default, False, False, String.Empty)
 
                     Dim listviewFilePath As String = ActivityLogPath & ReportStrings.cwh()
 
@@ -168,7 +168,7 @@ Namespace ActivityReports
         ''' progress is reported per list.
         ''' </summary>
         Private Sub ExportListItemsWithViews(ByVal printer As ReportWriter)
-            Dim sharepointDatabase As EvriBex.ListDataStore = Nothing
+            Dim sharepointDatabase As ListExport.ListExporter = Nothing
 
             Dim bSuccess As Boolean = False
 
@@ -176,7 +176,7 @@ Namespace ActivityReports
                 printer.OnPrepare()
 
                 Try
-                    sharepointDatabase = New EvriBex.ListDataStore(String.Empty, String.Empty, String.Empty, Nothing, SPAuthenticationMode.Default, False, False, String.Empty)
+                    sharepointDatabase = New ListExport.ListExporter(String.Empty, String.Empty, String.Empty, Nothing, SPAuthenticationMode.Default, False, False, String.Empty)
 
                     Dim listviewFilePath As String = ActivityLogPath & ReportStrings.cwh()
                     If IO.File.Exists(listviewFilePath) Then

@@ -27,9 +27,8 @@ Namespace ActivityReports
         Private groupName As String = ""
         Private showErrors As Boolean = True
         Private showWarnings As Boolean = True
-        Dim processStatusUpdater1 As usynL.StatusUpdater = New usynL.StatusUpdater(False)
         Dim statusText As String = ""
-        Dim xmlDocument As System.Data.DataSet = Nothing
+        Dim xmlDocument As System.Xml.XmlDocument = Nothing
 
         Dim taskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
 
@@ -171,7 +170,7 @@ Namespace ActivityReports
             reportPage = New __na3baa5369d1786105fedee4c.h8O9gZ(ReportStrings.cup())
             reportPage.Description = ReportStrings.dfq()
             ' Every navigation in the report browser raises this handler before it happens.
-            AddHandler CType(reportPage.ContentView, System.Windows.Forms.WebBrowser).Navigating, New System.Windows.Forms.WebBrowserNavigatingEventHandler(AddressOf Me.avt)
+            AddHandler CType(reportPage.ContentView, System.Windows.Forms.WebBrowser).Navigating, New System.Windows.Forms.WebBrowserNavigatingEventHandler(AddressOf Me.ReportBrowser_Navigating)
 
             finishPage = New __na3baa5369d1786105fedee4c.h8O9gZ(ReportStrings.cun())
             ' The finish page has no description text.

@@ -1899,8 +1899,9 @@ Friend NotInheritable Class ReportStrings
     Friend Shared Function dez() As String
         Return NameOf(dez)
     End Function
+    ''' <summary>A placeholder in the form its reader needs (the report's page size, a number); not the hidden text.</summary>
     Friend Shared Function dfa() As String
-        Return NameOf(dfa)
+        Return "0"
     End Function
     Friend Shared Function dfb() As String
         Return NameOf(dfb)
@@ -2634,6 +2635,73 @@ Friend NotInheritable Class ReportStrings
     End Function
     Friend Shared Function Њ() As String
         Return NameOf(Њ)
+    End Function
+    Friend Shared Function Ώ() As String
+        Return NameOf(Ώ)
+    End Function
+    Friend Shared Function Γ() As String
+        Return NameOf(Γ)
+    End Function
+    Friend Shared Function Δ() As String
+        Return NameOf(Δ)
+    End Function
+    Friend Shared Function Ε() As String
+        Return NameOf(Ε)
+    End Function
+    Friend Shared Function Η() As String
+        Return NameOf(Η)
+    End Function
+    Friend Shared Function Θ() As String
+        Return NameOf(Θ)
+    End Function
+    Friend Shared Function Κ() As String
+        Return NameOf(Κ)
+    End Function
+    Friend Shared Function Ο() As String
+        Return NameOf(Ο)
+    End Function
+    Friend Shared Function Π() As String
+        Return NameOf(Π)
+    End Function
+    Friend Shared Function Љ() As String
+        Return NameOf(Љ)
+    End Function
+    Friend Shared Function Ш() As String
+        Return NameOf(Ш)
+    End Function
+    Friend Shared Function ω() As String
+        Return NameOf(ω)
+    End Function
+    Friend Shared Function ς() As String
+        Return NameOf(ς)
+    End Function
+    ' The activity database's queries of the tree page's data source (ActivityReports.ExportDataSource).
+    Friend Shared Function SelectSiteRows() As String
+        Return NameOf(SelectSiteRows)
+    End Function
+    Friend Shared Function SelectListRows() As String
+        Return NameOf(SelectListRows)
+    End Function
+    Friend Shared Function SelectFolderRows() As String
+        Return NameOf(SelectFolderRows)
+    End Function
+    Friend Shared Function SelectItemRows() As String
+        Return NameOf(SelectItemRows)
+    End Function
+    Friend Shared Function SelectErrorCount() As String
+        Return NameOf(SelectErrorCount)
+    End Function
+    Friend Shared Function SelectIgnoredCount() As String
+        Return NameOf(SelectIgnoredCount)
+    End Function
+    Friend Shared Function SelectWarningCount() As String
+        Return NameOf(SelectWarningCount)
+    End Function
+    Friend Shared Function SelectSuccessCount() As String
+        Return NameOf(SelectSuccessCount)
+    End Function
+    Friend Shared Function SelectChildRows() As String
+        Return NameOf(SelectChildRows)
     End Function
 End Class
 End Namespace

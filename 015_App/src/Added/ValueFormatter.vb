@@ -17,6 +17,11 @@ Namespace Formatting
             Return Quote(value)
         End Function
 
+        ''' <summary>The same quoting under the name the activity log report calls (a row filter's value).</summary>
+        Public Shared Function EncloseWithQuotes(ByVal value As String) As String
+            Return Quote(value)
+        End Function
+
     End Class
 
 End Namespace

@@ -170,6 +170,8 @@ namespace Pelvera.SPListX.Exporting.Model
             // 015's task report: the list's columns, a list view's columns.
             List = Column,
             ListView = View,
+            // 015's activity report: a list view's columns.
+            ViewColumns = View,
 
             Metadata = Column
 

@@ -36,7 +36,10 @@ namespace Pelvera.SPListX.Exporting.Model
             Live = BrowseMode,
             // 015's task details and report: the search by a site query, and the preview (a kind of its own).
             SearchByQuery = SPSiteSyntax,
-            Preview = 6
+            Preview = 6,
+            // 015's activity report: the search by a SQL query and no search (kinds of their own).
+            SQL = 7,
+            None = 8
 
         }
 

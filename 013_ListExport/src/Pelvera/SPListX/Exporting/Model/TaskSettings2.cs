@@ -371,7 +371,9 @@ namespace Pelvera.SPListX.Exporting.Model
             SpecifyViews = ExportSelectedViews,
             SpecifiedView = ExportSelectedViews,
             Selected = ExportSelectedViews,
-            SpecificViews = ExportSelectedViews
+            SpecificViews = ExportSelectedViews,
+            // 015's activity report: no view exported.
+            None = DoNotExportView
         }
     }
 }
