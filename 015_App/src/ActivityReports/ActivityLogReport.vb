@@ -83,6 +83,7 @@ Namespace ActivityReports
             summaryPage.BannerText = ReportStrings.dfc()
             summaryGrid = CType(summaryPage.ContentView, System.Windows.Forms.DataGridView)
             AddHandler summaryGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
+            AddHandler summaryGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
             settingsPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.crv())
             settingsPage.Description = ReportStrings.dfd()
@@ -90,6 +91,7 @@ Namespace ActivityReports
             settingsPage.FooterText = ReportStrings.dff()
             contentGrid = CType(settingsPage.ContentView, System.Windows.Forms.DataGridView)
             AddHandler contentGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
+            AddHandler contentGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
             activityLogPage = New __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a(ReportStrings.crt())
             activityLogPage.Description = ReportStrings.dfg()

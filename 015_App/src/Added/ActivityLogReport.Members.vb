@@ -380,7 +380,6 @@ Namespace ActivityReports
         Private Sub ShowListUpdateAnalytics()
             Dim finishReport As New App.ImportOptions.ExportReport(TaskName, TaskType, CType(finishPage.ContentView, WebBrowser), ActivityLogPath & ReportStrings.TaskSettingsFileName())
             finishReport.Export()
-            IsLoaded = True
         End Sub
 
         ' The tree writers GridExporter calls (ActivityLogReport.13.vb:588-614): a row's children are loaded by
