@@ -41,7 +41,7 @@ Partial Public Class ActivityLogReport
         Try
             ' isReady is set only after both the count and the reader succeed. Any failure here is
             ' logged and leaves it False, so the paging below is skipped.
-            connectionString = New System.Text.StringBuilder(AppEnvironment.WorkbookSheets.GetDatabaseConnectionString(ActivityLogPath & ReportStrings.cwt, ReportStrings.cws))
+            connectionString = New System.Text.StringBuilder(AppCore.SheetReader.GetDatabaseConnectionString(ActivityLogPath & ReportStrings.cwt, ReportStrings.cws))
             connection = New System.Data.OleDb.OleDbConnection(connectionString.ToString)
             connection.Open()
             countCommand = New System.Data.OleDb.OleDbCommand

@@ -559,11 +559,11 @@ Namespace AppEnvironment
         End Function
     End Class
 
-    ''' <summary>The run's Access databases (ActivityLogReport.10.vb:44).</summary>
-    Friend NotInheritable Class WorkbookSheets
-        Private Sub New()
-        End Sub
+End Namespace
 
+Namespace AppCore
+    ''' <summary>The run's Access databases (ActivityLogReport.10.vb:44; the report's WorkbookSheets, as the batch pages').</summary>
+    Partial Friend NotInheritable Class SheetReader
         Public Shared Function GetDatabaseConnectionString(ByVal databasePath As String, ByVal password As String) As String
             Dim builder As New System.Data.OleDb.OleDbConnectionStringBuilder()
             builder.Provider = "Microsoft.Jet.OLEDB.4.0"
