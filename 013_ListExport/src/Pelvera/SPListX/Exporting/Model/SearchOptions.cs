@@ -26,8 +26,9 @@ namespace Pelvera.SPListX.Exporting.Model
             // 014's name for the mode whose results come from the task's own items file.
             FileContents = BrowseMode,
 
-            // The engine ListExporter's search by a site query (its batch settings decide the file names).
-            SPSiteSyntax,
+            // The engine ListExporter's search by a site query (its batch settings decide the file names); a value of its
+            // own (after FileContents = BrowseMode it would take BrowseFolder's 2).
+            SPSiteSyntax = 4,
             // 015's search export page: the SharePoint objects added to the task's items (its content table) by their
             // addresses, which the engine exports as the task's own items.
             Url = BrowseMode,
