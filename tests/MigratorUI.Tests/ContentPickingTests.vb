@@ -45,7 +45,7 @@ Public Class ContentPickingTests
     ''' A web as the wizard's credential page leaves it once 032's request-parity check has let the request manager
     ''' through (the test begins behind that check): the plain constructor, Windows credentials, its protocol managers.
     ''' </summary>
-    Private Shared Function ConnectWeb(ByVal url As String) As SPWeb
+    Friend Shared Function ConnectWeb(ByVal url As String) As SPWeb
         Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase
         Dim manager As HttpRequestManager = CType(Activator.CreateInstance(GetType(HttpRequestManager), True), HttpRequestManager)
         Dim setField = Sub(name As String, value As Object) GetType(HttpRequestManager).GetField(name, flags).SetValue(manager, value)
@@ -58,7 +58,7 @@ Public Class ContentPickingTests
         Return manager.Connect(url)
     End Function
 
-    Private Shared Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
+    Friend Shared Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
         Dim until As DateTime = DateTime.Now.AddSeconds(20)
         While Not condition() AndAlso DateTime.Now < until
             Application.DoEvents()
@@ -67,7 +67,7 @@ Public Class ContentPickingTests
         Return condition()
     End Function
 
-    Private Shared Function NodeTexts(ByVal nodes As TreeNodeCollection) As List(Of String)
+    Friend Shared Function NodeTexts(ByVal nodes As TreeNodeCollection) As List(Of String)
         Dim texts As New List(Of String)
         For Each node As TreeNode In nodes
             texts.Add(node.Text)
@@ -152,39 +152,6 @@ Public Class ContentPickingTests
                                      End Sub
         wizardTimer.Start()
         ListUpdater.Startup.Run({"migrate", "PickJob5", "Default"})
-        wizardTimer.Dispose()
-        dialogTimer.Dispose()
-
-        AssertBothSitesContentShownAndAccepted()
-    End Sub
-
-    ' Job 5 in the publish wizard ("publish <task> <type>" → TaskWizardForm, navigator App/ExportTasks ExportTaskView): its
-    ' content page (ExportWizard.SiteSelectionPage) opens the same dialog on the navigator's webs from its Configure button.
-    <Fact>
-    Public Sub PublishContentPageConfigureOpensTheSelectionDialogOnTheTasksWebs()
-        Dim dialogTimer As Timer = SelectionDialogUser()
-        Dim wizardTimer As New Timer With {.Interval = 200}
-        AddHandler wizardTimer.Tick, Sub()
-                                         wizardTimer.Stop()
-                                         Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
-                                         Try
-                                             Dim navigator As App.ExportTasks.ExportTaskView = CType(wizard.Navigator, App.ExportTasks.ExportTaskView)
-                                             navigator.TaskSettings.SourceSite.URL = _sourceUrl
-                                             navigator.TaskSettings.DestinationSite.URL = _destinationUrl
-                                             navigator.SourceWeb = ConnectWeb(_sourceUrl)
-                                             navigator.DestinationWeb = ConnectWeb(_destinationUrl)
-                                             CType(navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView(ExportWizard.Strings2.MigrateOptionsForm())
-                                             Dim page As ExportWizard.SiteSelectionPage = wizard.Controls.Find("ContainerPanel", True)(0).Controls.OfType(Of ExportWizard.SiteSelectionPage)().Single()
-                                             dialogTimer.Start()
-                                             page.ConfigureButton.PerformClick()
-                                         Catch ex As Exception
-                                             _failure = If(_failure, ex)
-                                         Finally
-                                             wizard.DialogResult = DialogResult.Abort
-                                         End Try
-                                     End Sub
-        wizardTimer.Start()
-        ListUpdater.Startup.Run({"publish", "PickJob5", "Default"})
         wizardTimer.Dispose()
         dialogTimer.Dispose()
 

@@ -21,7 +21,7 @@ Public Class SiteSelectionPage
     ''' One browser form is created with the page and reused on every click, so its settings carry
     ''' over between openings.
     ''' </summary>
-    Dim m_objBrowserForm As New Pelvera.XPlica.UIManagement.Dialogs.SelectItemsDialog()
+    Dim m_objBrowserForm As New MetadataViewer.SharePointBrowserForm()
     ''' <summary>
     ''' WithEvents lets processStatusUpdater_StatusChanged receive the requests started by
     ''' StartProcess.
@@ -140,9 +140,9 @@ Public Class SiteSelectionPage
         ' The browser opens only when both connections succeeded; a failed or cancelled load
         ' leaves its field Nothing and the click does nothing more.
         If m_objSource IsNot Nothing AndAlso m_objDestination IsNot Nothing Then
-            m_objBrowserForm.Tasksettings = m_objTaskSettings
-            m_objBrowserForm.SourceWeb = m_objSource
-            m_objBrowserForm.DestinationWeb = m_objDestination
+            m_objBrowserForm.ExportTask = m_objTaskSettings
+            m_objBrowserForm.SourceSite = m_objSource
+            m_objBrowserForm.DestinationSite = m_objDestination
             If m_objBrowserForm.ShowDialog(Me.FindForm()) = System.Windows.Forms.DialogResult.OK Then
             End If
         End If
@@ -167,8 +167,7 @@ Public Class SiteSelectionPage
             m_objTaskSettings = objHost.TaskSettings
             m_objSource = objHost.SourceWeb
             m_objDestination = objHost.DestinationWeb
-            m_objBrowserForm.IsSourceDirty = True
-            m_objBrowserForm.IsTargetDirty = True
+            m_objBrowserForm.IsBusy = True
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             ' Columns must not be generated before binding, so only the four designer columns
             ' appear, matched to the table by DataPropertyName.

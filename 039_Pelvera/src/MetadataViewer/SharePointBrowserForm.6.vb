@@ -1,5 +1,8 @@
 Imports ExportWizard
 Imports Pelvera.SharePoint
+Imports ITreeModel
+Imports RemotingHelpers
+Imports System.Linq
 
 Namespace MetadataViewer
 Partial Public Class SharePointBrowserForm

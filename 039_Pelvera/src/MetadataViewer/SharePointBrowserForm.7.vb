@@ -5,7 +5,6 @@ Namespace MetadataViewer
     Partial Public Class SharePointBrowserForm
         Inherits Form
 
-        Private Property processStatusUpdater As StatusReporting.ProgressReporter
 
         ''' <summary>
         ''' Loads one page of 100 rows into either the upper or the lower view. _isSearchRequested

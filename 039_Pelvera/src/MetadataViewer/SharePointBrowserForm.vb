@@ -16,13 +16,11 @@ Partial Public Class SharePointBrowserForm
     ''' handlers from the old control and attaches them to the new one, so replacing a control keeps
     ''' its handlers. Setting a field to Nothing drops its handlers.
     ''' </summary>
-    Friend WithEvents _cancelButton As System.Windows.Forms.Button
     Friend WithEvents _buttonImageList As System.Windows.Forms.ImageList
     Friend WithEvents _okButton As System.Windows.Forms.Button
     Friend WithEvents _destinationUrlTextBox As System.Windows.Forms.TextBox
     Friend WithEvents _destinationTitleLabel As System.Windows.Forms.Label
     Friend WithEvents _destinationTitlePanel As System.Windows.Forms.Panel
-    Friend WithEvents _titleLabel As System.Windows.Forms.Label
     Friend WithEvents _sourcePanel As System.Windows.Forms.Panel
     Friend WithEvents _titlePanel As System.Windows.Forms.Panel
     Friend WithEvents _sourceDestinationSplitter As System.Windows.Forms.Splitter
@@ -32,7 +30,6 @@ Partial Public Class SharePointBrowserForm
     Friend WithEvents _sourcePathTextBox As System.Windows.Forms.TextBox
     Friend WithEvents _sourceTitleLabel As System.Windows.Forms.Label
     Friend WithEvents _sourceSplitContainer As System.Windows.Forms.SplitContainer
-    Friend WithEvents _sourceTabControl As System.Windows.Forms.TabControl
     Friend WithEvents _sourceViewPage As System.Windows.Forms.TabPage
     Friend WithEvents _destinationSplitContainer As System.Windows.Forms.SplitContainer
     Friend WithEvents _destinationTabControl As System.Windows.Forms.TabControl
@@ -46,8 +43,6 @@ Partial Public Class SharePointBrowserForm
     Friend WithEvents _removeButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents _orderingPanel As System.Windows.Forms.Panel
     Friend WithEvents _moveLastButton As System.Windows.Forms.Button
-    Friend WithEvents _moveDownButton As System.Windows.Forms.Button
-    Friend WithEvents _moveUpButton As System.Windows.Forms.Button
     Friend WithEvents _moveTopButton As System.Windows.Forms.Button
     Friend WithEvents _sourceViewList As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents _destinationViewList As System.Windows.Forms.ContextMenuStrip
@@ -94,7 +89,6 @@ Partial Public Class SharePointBrowserForm
     Friend WithEvents _sourceBackButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents _addButton As System.Windows.Forms.Button
     Friend WithEvents _destinationSearchTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _destinationSearchButton As System.Windows.Forms.Button
     Friend WithEvents _destinationSearchResultsTabPage As System.Windows.Forms.TabPage
     Friend WithEvents _destinationSearchToolStrip As System.Windows.Forms.ToolStrip
     Friend WithEvents _destinationNextButton As System.Windows.Forms.ToolStripButton
@@ -232,6 +226,7 @@ Partial Public Class SharePointBrowserForm
         ' fields are Nothing until it assigns them, and Handles-clause handlers attach only at
         ' that assignment.
         InitializeControls()
+        JoinLayoutControls()
     End Sub
 
     'Form overrides dispose to clean up the component list.

@@ -157,6 +157,8 @@ Namespace Pelvera.SharePoint.Remoting.Search
         [Default] = FASTSearch
         ' 027's SelectItemsDialog designer sets its destination tree so: the standard search service.
         Search = StandardSearch
+        ' 039's SharePointBrowserForm designer sets its trees so (the standard search service, as Search).
+        SearchService = StandardSearch
         ' 027's ImportForm designer sets its destination tree so (the SharePoint server's search).
         MOSS = EnterpriseSearch
     End Enum
