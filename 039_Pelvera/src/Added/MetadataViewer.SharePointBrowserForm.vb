@@ -131,8 +131,11 @@ Namespace ITreeModel
         Public Property FilterText As String = String.Empty
         Public Property ShowingResultsMessage As Boolean
 
+        ''' <summary>Whether the view menu's choice shows items beside folders (the tree's level filter does the loading).</summary>
+        Public Property ShowItems As Boolean = True
+
         Public Sub SetShowItems(ByVal showItems As Boolean)
-            ShowFolders = Not showItems OrElse ShowFolders
+            Me.ShowItems = showItems
         End Sub
 
         ''' <summary>The column of the custom filter (-1: none).</summary>
@@ -335,6 +338,7 @@ Namespace ITreeModel
             MyBase.New(web, rules)
         End Sub
 
+        ''' <summary>The form hands the task's source site beside the web; the dialog reads its properties from the web.</summary>
         Public Sub New(ByVal taskSite As Object, ByVal web As SPWeb, ByVal rules As SearchRules)
             MyBase.New(web, rules)
         End Sub
