@@ -737,10 +737,6 @@ Namespace RemotingHelpers
 
     Partial Public NotInheritable Class CsvFormatter
 
-        Public Shared Function QuoteValue(ByVal value As Object) As String
-            Return Pelvera.Windows.Application.Text.StringFormat.Quotes(value)
-        End Function
-
         ''' <summary>A url as a search query holds it.</summary>
         Public Shared Function EscapeUrl(ByVal url As String) As String
             Return Uri.EscapeUriString(url)
