@@ -23,8 +23,14 @@ Public Class MetadataViewerTests
         Using viewer As New MetadataViewer.MetadataViewForm("size")
             viewer.SourceTable = table
             viewer.Show()
-            Application.DoEvents()
             Dim grid As DataGridView = DirectCast(viewer.Controls.Find(ExportWizard.Strings2.MetadataDataGridView_Name(), True)(0), DataGridView)
+            ' The status dialog fills the grid on its worker: wait for the fill's last row, as a user would.
+            Dim until As DateTime = DateTime.Now.AddSeconds(20)
+            Do
+                Application.DoEvents()
+                System.Threading.Thread.Sleep(20)
+            Loop Until grid.Rows.Cast(Of DataGridViewRow).Count(Function(row) Not row.IsNewRow) >= 3 OrElse DateTime.Now > until
+            Application.DoEvents()
             Assert.Equal(2, grid.Columns.Count)
             Assert.Equal(3, grid.Rows.Cast(Of DataGridViewRow).Count(Function(row) Not row.IsNewRow))
             Assert.Equal("Second", grid.Rows(1).Cells(1).Value)

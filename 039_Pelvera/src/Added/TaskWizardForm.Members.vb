@@ -21,12 +21,14 @@ Partial Public Class TaskWizardForm
     ''' <summary>
     ''' The task the Context names (saved, or new of its type) is edited in the page panel by the navigator of its type,
     ''' chosen as the migrator's task wizard chooses its own (LibraryTaskWizard.OnLoad): "Default" the export task
-    ''' navigator, "BatchTask" the web copy navigator, any other type the bulk navigator; the first page is shown.
+    ''' navigator (and the export-via-CSV type, the one whose task has the items table that this navigator's content page
+    ''' edits: 018 ExportItemsDataFile), "BatchTask" the web copy navigator, any other type the bulk navigator; the first
+    ''' page is shown.
     ''' </summary>
     Private Sub TaskWizardForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         taskSettings = Pelvera.XPlica.Exporting.Model.TaskSettings.CreateInstance(Context.TaskName, Context.TaskType)
         Select Case Context.TaskType
-            Case "Default"
+            Case "Default", Pelvera.XPlica.Exporting.XPlicaListManagement15.XPlicaTaskType.ExportOperationViaCSV
                 Navigator = New App.ExportTasks.ExportTaskView(ContainerPanel, taskSettings)
             Case "BatchTask"
                 Navigator = New App.ExportTasks.WebCopyTaskView(ContainerPanel, taskSettings)
