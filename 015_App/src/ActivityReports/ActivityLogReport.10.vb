@@ -41,7 +41,7 @@ Partial Public Class ActivityLogReport
         Try
             ' isReady is set only after both the count and the reader succeed. Any failure here is
             ' logged and leaves it False, so the paging below is skipped.
-            connectionString = New System.Text.StringBuilder(AppEnvironment.WorkbookSheets.GetDatabaseConnectionString(ActivityLogPath & ReportStrings.cwt, ReportStrings.cws))
+            connectionString = New System.Text.StringBuilder(AppCore.SheetReader.GetDatabaseConnectionString(ActivityLogPath & ReportStrings.cwt, ReportStrings.cws))
             connection = New System.Data.OleDb.OleDbConnection(connectionString.ToString)
             connection.Open()
             countCommand = New System.Data.OleDb.OleDbCommand
@@ -281,7 +281,7 @@ Partial Public Class ActivityLogReport
         Dim exportPhysical As Boolean = False
 
         Try
-            Dim dataStore As New EvriBex.ListDataStore("", "", "", Nothing, Nothing, False, False, "")
+            Dim dataStore As New ListExport.ListExporter("", "", "", Nothing, Nothing, False, False, "")
             If File.Exists(settingsFile) Then
                 dataStore.StoreDataSet.ReadXml(settingsFile)
                 Dim settingsTable As DataTable = dataStore.StoreDataSet.Tables(ReportStrings.cwi)

@@ -27,9 +27,8 @@ Namespace ActivityReports
         Private groupName As String = ""
         Private showErrors As Boolean = True
         Private showWarnings As Boolean = True
-        Dim processStatusUpdater1 As usynL.StatusUpdater = New usynL.StatusUpdater(False)
         Dim statusText As String = ""
-        Dim xmlDocument As System.Data.DataSet = Nothing
+        Dim xmlDocument As System.Xml.XmlDocument = Nothing
 
         Dim taskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
 
@@ -84,6 +83,7 @@ Namespace ActivityReports
             summaryPage.BannerText = ReportStrings.dfc()
             summaryGrid = CType(summaryPage.ContentView, System.Windows.Forms.DataGridView)
             AddHandler summaryGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
+            AddHandler summaryGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
             settingsPage = New __na3baa5369d1786105fedee4c.__neca58f4f5e79f521473f012b(ReportStrings.crv())
             settingsPage.Description = ReportStrings.dfd()
@@ -91,6 +91,7 @@ Namespace ActivityReports
             settingsPage.FooterText = ReportStrings.dff()
             contentGrid = CType(settingsPage.ContentView, System.Windows.Forms.DataGridView)
             AddHandler contentGrid.Click, New System.EventHandler(AddressOf Me.OpenLinkOnClick)
+            AddHandler contentGrid.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.TrackLeftButtonDown)
 
             activityLogPage = New __na3baa5369d1786105fedee4c.__n271d0838e750648650d2934a(ReportStrings.crt())
             activityLogPage.Description = ReportStrings.dfg()
@@ -171,7 +172,7 @@ Namespace ActivityReports
             reportPage = New __na3baa5369d1786105fedee4c.h8O9gZ(ReportStrings.cup())
             reportPage.Description = ReportStrings.dfq()
             ' Every navigation in the report browser raises this handler before it happens.
-            AddHandler CType(reportPage.ContentView, System.Windows.Forms.WebBrowser).Navigating, New System.Windows.Forms.WebBrowserNavigatingEventHandler(AddressOf Me.avt)
+            AddHandler CType(reportPage.ContentView, System.Windows.Forms.WebBrowser).Navigating, New System.Windows.Forms.WebBrowserNavigatingEventHandler(AddressOf Me.ReportBrowser_Navigating)
 
             finishPage = New __na3baa5369d1786105fedee4c.h8O9gZ(ReportStrings.cun())
             ' The finish page has no description text.
