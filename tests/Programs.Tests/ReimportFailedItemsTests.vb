@@ -79,6 +79,15 @@ Public Class ReimportFailedItemsTests
         Using filter As New Pelvera.Dockit.UIManagement.ReImportFilter(task, history)
             Dim control = Function(name As String) CType(filter.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(filter), Control)
             Dim grid As DataGridView = CType(control("ItemsDataGridView"), DataGridView)
+            ' Mono's grid can't paint an Icon in an image column (a .NET grid can): the failed paints left the graphics
+            ' state broken, and a later test's host crashed in native code. The test hands the grid the icon's bitmap.
+            AddHandler grid.CellFormatting,
+                Sub(o As Object, e As DataGridViewCellFormattingEventArgs)
+                    If TypeOf e.Value Is System.Drawing.Icon Then
+                        e.Value = DirectCast(e.Value, System.Drawing.Icon).ToBitmap()
+                        e.FormattingApplied = True
+                    End If
+                End Sub
             ' The window is modal: a timer drives it once its items are listed, and ends it if they never are.
             Dim driver As New Timer With {.Interval = 200}
             Dim started As DateTime = DateTime.Now
