@@ -7,6 +7,11 @@
 '     ListUpdater.exe publish <task> <task type>     the publish wizard (039 TaskWizards.FileExportTask.ShowWizard →
 '                                                    TaskWizardForm, whose navigator App.ExportTasks.ExportTaskView walks
 '                                                    the ExportWizard pages); Finish saves the task
+'     ListUpdater.exe reimport <task> <task type> <history folder>
+'                                                    the re-import of a run's failed and unprocessed entries (039
+'                                                    ReImportFilter on the saved task, its history folder under the
+'                                                    given folder); OK saves the task's re-import file and marks the
+'                                                    task a re-import
 ' A saved migrator task runs through 042 (AppTaskMonitor.exe).
 <Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("MigratorUI.Tests")>
 
@@ -15,11 +20,13 @@ Partial Module Startup
     ''' <summary>The migrator's verbs: True when the first argument names one (the rest is then its task and type).</summary>
     Friend Function IsMigratorVerb(ByVal arguments() As String) As Boolean
         Return arguments.Length > 0 AndAlso (String.Equals(arguments(0), "migrate", StringComparison.OrdinalIgnoreCase) OrElse
-                                             String.Equals(arguments(0), "publish", StringComparison.OrdinalIgnoreCase))
+                                             String.Equals(arguments(0), "publish", StringComparison.OrdinalIgnoreCase) OrElse
+                                             String.Equals(arguments(0), "reimport", StringComparison.OrdinalIgnoreCase))
     End Function
 
     ''' <summary>Opens what the migrator's verb names; False when the arguments name nothing or the wizard was not finished.</summary>
     Friend Function RunMigrator(ByVal arguments() As String) As Boolean
+        If arguments.Length = 4 AndAlso String.Equals(arguments(0), "reimport", StringComparison.OrdinalIgnoreCase) Then Return ShowReimportFilter(arguments(1), arguments(2), arguments(3))
         If arguments.Length <> 3 Then Return False
         If String.Equals(arguments(0), "publish", StringComparison.OrdinalIgnoreCase) Then Return ShowPublishWizard(arguments(1), arguments(2))
         Return ShowMigratorTaskWizard(arguments(1), arguments(2))
@@ -29,6 +36,15 @@ Partial Module Startup
     Friend Function ShowPublishWizard(ByVal taskName As String, ByVal taskType As String) As Boolean
         Dim task As New TaskWizards.FileExportTask With {.ApplicationPath = Application.StartupPath, .TaskName = taskName, .TaskType = taskType}
         Return task.ShowWizard() = DialogResult.OK
+    End Function
+
+    ''' <summary>Opens the re-import selection for the saved task; True when it was closed with OK (the re-import saved).</summary>
+    Friend Function ShowReimportFilter(ByVal taskName As String, ByVal taskType As String, ByVal historyPath As String) As Boolean
+        If Not Pelvera.XPlica.TaskManagerBase.IsTaskExists(taskName) Then Return False
+        Dim settings As Pelvera.XPlica.Exporting.Model.TaskSettings = Pelvera.XPlica.Exporting.Model.TaskSettings.CreateInstance(taskName, taskType)
+        Using filter As New Pelvera.XPlica.UIManagement.ReImportFilter(settings, historyPath)
+            Return filter.ShowDialog() = DialogResult.OK
+        End Using
     End Function
 
     ''' <summary>Opens the migrator's task wizard; True when it was finished (the task saved).</summary>

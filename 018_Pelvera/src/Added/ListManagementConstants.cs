@@ -2,43 +2,48 @@
 // need to work (file extension, CSV delimiter and quotes, zero, the 57-place header format that Save describes) carry
 // that text; the other texts are not in the first commit
 // and each such member holds its own name (column names, messages, module names).
+// The re-import table's names (ItemsToReimport) carry the texts their readers use: its columns the names 039's
+// ReImportFilter reads (SNo, Index, DoesInclude, Source, Destination, TotalWebs … Unprocessed, "Total Size") and the
+// runner reads from the re-import file (Index, Source, Destination); the processed-items file it reads is the one the
+// runner writes per source entry (035 XMLWriter.UpdateXML: Item elements; the three kinds' counts DMM/Pum/CM = web,
+// list and item, as the row's "a/b/c" texts list them; sequential = errors, trailing = ignored, up to version 10 = completed).
 namespace Pelvera.XPlica.Exporting.XPlicaListManagement15
 {
     public static class XPlicaList
     {
         public const string BytesPrefix = nameof(BytesPrefix);
-        public const string DestinationIndexColumnName = nameof(DestinationIndexColumnName);
-        public const string DestinationPathColumnName = nameof(DestinationPathColumnName);
-        public const string DestinationVersionColumnName = nameof(DestinationVersionColumnName);
-        public const string DistributionRowElementName = nameof(DistributionRowElementName);
-        public const string FailedFilesColumnName = nameof(FailedFilesColumnName);
+        public const string DestinationIndexColumnName = "Index";
+        public const string DestinationPathColumnName = "Destination";
+        public const string DestinationVersionColumnName = "Completed";
+        public const string DistributionRowElementName = "Item";
+        public const string FailedFilesColumnName = "Errors";
         public const string FailedToReadProcessedItemFile = nameof(FailedToReadProcessedItemFile);
         public const string GigaBytesPrefix = nameof(GigaBytesPrefix);
-        public const string HiddenRowColumnName = nameof(HiddenRowColumnName);
-        public const string IncludeColumnName = nameof(IncludeColumnName);
+        public const string HiddenRowColumnName = "SNo";
+        public const string IncludeColumnName = "DoesInclude";
         public const string IndexColumnName = nameof(IndexColumnName);
         public const string KiloBytesPrefix = nameof(KiloBytesPrefix);
         public const string MegaBytesPrefix = nameof(MegaBytesPrefix);
         public const string MigrationPlanErrorMessage = nameof(MigrationPlanErrorMessage);
         public const string MigrationResultColumnName = nameof(MigrationResultColumnName);
         public const string MigrationStatusColumnName = nameof(MigrationStatusColumnName);
-        public const string PendingFilesColumnName = nameof(PendingFilesColumnName);
+        public const string PendingFilesColumnName = "Unprocessed";
         public const string ReimportRemarksColumnName = nameof(ReimportRemarksColumnName);
         public const string ResultDetailsColumnName = nameof(ResultDetailsColumnName);
-        public const string SequencialCountOfFilesWithUniqueNames_CM = nameof(SequencialCountOfFilesWithUniqueNames_CM);
-        public const string SequencialCountOfFilesWithUniqueNames_DMM = nameof(SequencialCountOfFilesWithUniqueNames_DMM);
-        public const string SequencialCountOfFilesWithUniqueNames_Pum = nameof(SequencialCountOfFilesWithUniqueNames_Pum);
+        public const string SequencialCountOfFilesWithUniqueNames_CM = "ItemErrors";
+        public const string SequencialCountOfFilesWithUniqueNames_DMM = "WebErrors";
+        public const string SequencialCountOfFilesWithUniqueNames_Pum = "ListErrors";
         public const string SourceCompliancePolicy = nameof(SourceCompliancePolicy);
         public const string SourceCompliancePolicyCaption = nameof(SourceCompliancePolicyCaption);
         public const string SourceCompliancePolicyHold = nameof(SourceCompliancePolicyHold);
         public const string SourceCompliancePolicyHoldCaption = nameof(SourceCompliancePolicyHoldCaption);
-        public const string SourceDmmFilesCount = nameof(SourceDmmFilesCount);
-        public const string SourceFilesCount = nameof(SourceFilesCount);
-        public const string SourceNumberOfVersions = nameof(SourceNumberOfVersions);
-        public const string SourcePathColumnName = nameof(SourcePathColumnName);
+        public const string SourceDmmFilesCount = "TotalItems";
+        public const string SourceFilesCount = "TotalWebs";
+        public const string SourceNumberOfVersions = "ProcessedSize";
+        public const string SourcePathColumnName = "Source";
         public const string SourcePreservation = nameof(SourcePreservation);
         public const string SourcePreservationCaption = nameof(SourcePreservationCaption);
-        public const string SourcePumFilesCount = nameof(SourcePumFilesCount);
+        public const string SourcePumFilesCount = "TotalLists";
         public const string SourceRetentionLabel = nameof(SourceRetentionLabel);
         public const string SourceRetentionLabelCaption = nameof(SourceRetentionLabelCaption);
         public const string SourceRetentionLabelString = nameof(SourceRetentionLabelString);
@@ -47,22 +52,22 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement15
         public const string SourceRetentionPolicyString = nameof(SourceRetentionPolicyString);
         public const string SourceReviewStatus = nameof(SourceReviewStatus);
         public const string SourceReviewStatusCaption = nameof(SourceReviewStatusCaption);
-        public const string SourceSize = nameof(SourceSize);
+        public const string SourceSize = "Total Size";
         public const string SourceSizeCaption = nameof(SourceSizeCaption);
         public const string SourceSizeInBytes = nameof(SourceSizeInBytes);
         public const string SourceSizeInBytesCaption = nameof(SourceSizeInBytesCaption);
-        public const string SourceURLBeforeDMM = nameof(SourceURLBeforeDMM);
+        public const string SourceURLBeforeDMM = "SourcePath";
         public const string SourceUrlColumnName = nameof(SourceUrlColumnName);
         public const string SourceVersionColumnName = nameof(SourceVersionColumnName);
-        public const string TargetURLAfterDMM = nameof(TargetURLAfterDMM);
+        public const string TargetURLAfterDMM = "DestinationPath";
         public const string TaskInventory = nameof(TaskInventory);
         public const string TaskLog = nameof(TaskLog);
-        public const string TrailingCountOfFilesWithUniqueNames_CM = nameof(TrailingCountOfFilesWithUniqueNames_CM);
-        public const string TrailingCountOfFilesWithUniqueNames_DMM = nameof(TrailingCountOfFilesWithUniqueNames_DMM);
-        public const string TrailingCountOfFilesWithUniqueNames_Pum = nameof(TrailingCountOfFilesWithUniqueNames_Pum);
-        public const string UpToVersion10Files_CM = nameof(UpToVersion10Files_CM);
-        public const string UpToVersion10Files_DMM = nameof(UpToVersion10Files_DMM);
-        public const string UpToVersion10Files_Pum = nameof(UpToVersion10Files_Pum);
+        public const string TrailingCountOfFilesWithUniqueNames_CM = "ItemIgnored";
+        public const string TrailingCountOfFilesWithUniqueNames_DMM = "WebIgnored";
+        public const string TrailingCountOfFilesWithUniqueNames_Pum = "ListIgnored";
+        public const string UpToVersion10Files_CM = "ItemCompleted";
+        public const string UpToVersion10Files_DMM = "WebCompleted";
+        public const string UpToVersion10Files_Pum = "ListCompleted";
         public const string VersionColumnName = nameof(VersionColumnName);
         public const string ZeroValue = "0";
     }

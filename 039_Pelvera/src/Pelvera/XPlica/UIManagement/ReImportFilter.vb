@@ -176,9 +176,8 @@ Public Class ReImportFilter
 
             ' Appends the reimport Activity errors file path to activity errors file path 
             _taskSettings.ReimportActivityFileName = _activityErrorsFilePath + _taskSettings.ReimportActivityErrorsFileName
-            ' This reads ReimportActivityFileName as assigned on the line above, so the two
-            ' assignments must stay in this order.
-            _taskSettings.ReimportActivity = _activityErrorsFilePath + _taskSettings.ReimportActivityFileName
+            ' Save copies this file into the task's staging area; it is the file named on the line above.
+            _taskSettings.ReimportActivity = _taskSettings.ReimportActivityFileName
 
             ' Set the width of dataGridViews
             ItemsDataGridView.Columns(SNo.Name).Width = 45
