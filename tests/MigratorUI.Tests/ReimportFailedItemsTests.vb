@@ -41,6 +41,13 @@ Public Class ReimportFailedItemsTests
 
         Dim listed As New List(Of String)
         Dim errors As String = Nothing
+        ' A message over the dialog (OK's save failed) is closed, so that the test fails instead of waiting.
+        Dim closer As New Timer With {.Interval = 500}
+        AddHandler closer.Tick, Sub()
+                                    For Each message As Form In Application.OpenForms.Cast(Of Form)().Where(Function(open) Not TypeOf open Is ReImportFilter AndAlso Not TypeOf open Is Pelvera.Windows.Application.UI.ProcessStatusDialog).ToArray()
+                                        message.Close()
+                                    Next
+                                End Sub
         ' The dialog is modal: once it is up, the test works it from a timer of the same message loop.
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
@@ -57,6 +64,7 @@ Public Class ReimportFailedItemsTests
                                        ' A click on the third entry's box unticks it (the grid's own click handler).
                                        Dim onClick As MethodInfo = GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic)
                                        onClick.Invoke(grid, {New DataGridViewCellEventArgs(grid.Columns("DoesInclude").Index, 1)})
+                                       closer.Start()
                                        DirectCast(filter.Controls.Find("cmdOK", True)(0), Button).PerformClick()
                                    Finally
                                        If filter.DialogResult = DialogResult.None Then filter.DialogResult = DialogResult.Abort
@@ -69,6 +77,7 @@ Public Class ReimportFailedItemsTests
         timer.Start()
         Dim saved As Boolean = ListUpdater.Startup.Run({"reimport", "ReimportJob4", "Default", historyPath})
         timer.Dispose()
+        closer.Dispose()
         RemoveHandler Application.ThreadException, paintFailure
 
         Assert.Equal({"http://src/sites/a", "http://src/sites/c"}, listed)
