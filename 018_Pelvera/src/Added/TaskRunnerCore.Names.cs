@@ -200,6 +200,7 @@ namespace Pelvera.XPlica
         {
             _taskName = taskName;
             _taskType = taskType;
+            ReadReimportFromSavedTask();
             TaskRunnerEventSource.StatusUpdated += (sender, e) => TaskRunnerEventSource.OnTaskRunnerProgressChange(GetProgress(e.Status));
         }
 
