@@ -182,7 +182,9 @@ namespace Pelvera.DocKIT.Controls
         // 022's twin of that validator (CredentialDialogs/ValidationDialog) names it so.
         CurrentCellValue = MappedColumn,
         // 027's App/Scheduling/ColumnMappingView (its MetadataNameOptions) names the name's source by the same groups.
-        None = UseDefault, MetadataFile = FromMetadata, CustomProperties = FromCustomProperty, CustomFunction = Usefunction
+        None = UseDefault, MetadataFile = FromMetadata, CustomProperties = FromCustomProperty, CustomFunction = Usefunction,
+        // 022's App/FieldMapping/ColumnMappingView names them so: no source, a typed name, a function.
+        DefaultBlank = UseDefault, Custom = Specified, Function = Usefunction
     }
 
     /// <summary>

@@ -259,7 +259,7 @@ Partial Public Class ColumnMappingView
 
     Public Overrides Sub Save()
         Try
-            TaskSettings.Lookup.MappingOption = MappingOptions.UseTemplate
+            TaskSettings.Lookup.MappingOption = Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseTemplate
             TaskSettings.Lookup.MetadataOption = MetadataOptions.ColumnMapping
 
             Dim ColMappingName As String = String.Empty

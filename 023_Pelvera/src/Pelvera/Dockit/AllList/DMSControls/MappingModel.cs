@@ -10,23 +10,27 @@ namespace Pelvera.DMS.Controls
     // gives these options; the approval statuses it stores as the status option are the last five members there.
     // 027's metadata column-mapping page (Wizard/Pages/ColumnMappingPage, GetDefaultValues) names the options of these four sets
     // by the source group it reads a saved option as: none (Blank, Previous), a metadata column, a fixed value, a function, a
-    // custom property.
+    // custom property. 022's App/FieldMapping/ColumnMappingView names the same groups DefaultBlank, MetadataFile, FileProperties.
     public enum MetadataSystemDateUpdateOptions { None, CurrentSystemDateTime, Specific, SpecificColumn, Function, CustomProperties,
         UseDefault = None, UseUpdateTime = CurrentSystemDateTime, UseSpecifiedDate = Specific,
         Blank = None, Previous = CurrentSystemDateTime, UseFolderImportDate = SpecificColumn, UseFolderCreationDate = Specific,
-        UseFolderUpdationDate = Function, UseFolderCreationDateTime = CustomProperties }
+        UseFolderUpdationDate = Function, UseFolderCreationDateTime = CustomProperties,
+        DefaultBlank = None, MetadataFile = SpecificColumn, FileProperties = CurrentSystemDateTime }
     public enum MetadataSystemUserUpdateOptions { None, CurrentContributor, Specific, SpecificColumn, Function, CustomProperties,
         UseDefault = None, UseSpecifiedUser = Specific,
         Blank = None, Previous = CurrentContributor, UseFolderCreatedBy = SpecificColumn, UseFolderCheckedOutBy = Specific,
-        UseFolderModifiedBy = Function, UseCustomProperty = CustomProperties }
+        UseFolderModifiedBy = Function, UseCustomProperty = CustomProperties,
+        DefaultBlank = None, MetadataFile = SpecificColumn, FileProperties = CurrentContributor }
     // Same values as Pelvera.DocKIT.Controls.ContentTypeOptions, which the task's own metadata settings keep.
     public enum MetadataContentTypeOptions { None = 0, Specific = 1, CustomProperties = 2, SpecificColumn = 3, Function = 4, Default = 5,
         UseDefault = Default, UseSpecified = Specific,
         Blank = None, Previous = Default, UseDocumentLibraryDefault = SpecificColumn, UseFolderLibraryDefault = Specific,
-        UseSpecificContentType = Function, UseCustomProperty = CustomProperties }
+        UseSpecificContentType = Function, UseCustomProperty = CustomProperties,
+        DefaultBlank = None, MetadataFile = SpecificColumn, FileProperties = Default }
     public enum MetadataCheckInCommentOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties, IncludeMetadataCheckInComments,
         Blank = None, Previous = Default, UseTitle = SpecificColumn, UseComment = Specific, UseBoth = Function,
-        UseCustomProperty = CustomProperties }
+        UseCustomProperty = CustomProperties,
+        DefaultBlank = None, MetadataFile = SpecificColumn, FileProperties = Default }
     public enum MetadataApproverCommentOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties,
         UseSpecified = Specific }
     public enum MetadataContentApprovalStatusOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties, DoNothing,

@@ -10,7 +10,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
     /// </summary>
     [XmlType(TypeName = "MetadataSettings",
         Namespace = "http://schemas.docs.example/DocKIT2010/metadatasettings/")]
-    public class MetadataSettings
+    public partial class MetadataSettings
     {
         [XmlAttribute]
         public ContentTypeOptions FolderContentTypeOption;
