@@ -781,7 +781,12 @@ namespace Pelvera.DocKIT.AllList.Updating
         None,
         DeleteFolderItems,
         DeleteItemButKeepFoldersIntact,
-        DeleteTopLevelItemsOnly
+        DeleteTopLevelItemsOnly,
+        // 022's folder options page (App/MetadataPages/FolderOptionsPage): what a delete does with a traversed folder.
+        DeleteFolder,
+        FailImport,
+        SkipFolders,
+        NoAction = None
     }
 
     /// <summary>The credential that a scheduled run uses for a saved user context.</summary>

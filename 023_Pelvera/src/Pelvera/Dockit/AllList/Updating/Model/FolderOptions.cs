@@ -11,7 +11,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
     /// </summary>
     [XmlType(TypeName = "FolderOptions",
          Namespace = "http://schemas.docs.example/DocKIT2010/folderoptions/")]
-    public class FolderOptions
+    public partial class FolderOptions
     {
         [XmlAttribute]
         public bool CreateUnavailableFolders;

@@ -9,5 +9,11 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         UpdateTopLevelItemsOnly,
         UpdateAllItemsButNotSubFolders,
         UpdateAllItemsAndSubFolders,
+        // 022's folder options page (App/MetadataPages/FolderOptionsPage): which folder properties an update of a
+        // traversed folder writes.
+        NoAction,
+        NotMatchingFolderProperties,
+        MatchingFolderProperties,
+        AllFolderProperties,
     }
 }
