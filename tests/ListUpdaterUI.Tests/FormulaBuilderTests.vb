@@ -72,4 +72,69 @@ Public Class FormulaBuilderTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The same from the program's start: the library wizard for a saved task with a function row, on its column mapping
+    ''' page (Wizards/UpdateViews/ColumnMapping), lists the function under the function group; choosing it on the empty
+    ''' row opens that page's formula builder (027's FunctionBuilder, FormulaDialog's twin) with the formula in its editor
+    ''' (after the leading equal sign and under the editor's name, string-table placeholders here).
+    ''' </summary>
+    <Fact>
+    Public Sub ColumnMappingPageFromTheStartOpensTheBuilderWithTheRowsFormula()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "formulaBuilderStart_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(root)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", root)
+        ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = root
+        Dim preview As String = Nothing
+        Dim listed As Boolean = False
+        Dim ticks As Integer = 0
+        Try
+            Dim task As TaskSettings = TaskSettings.CreateInstance("", "LibraryTaskTypeName")
+            task.TaskName = "Contacts"
+            task.ActionType = Pelvera.DocKIT.AllList.BaseActionType.Update
+            task.Metadata.Columns.Add("Status")
+            task.Metadata.columnMapping.Add(New ColumnMapping("Function Builder", "LEFT([Status],3)", "Title", ""))
+            Assert.True(task.Save(True))
+
+            Using timer As New Timer()
+                timer.Interval = 300
+                AddHandler timer.Tick, Sub()
+                                           Dim builder As Pelvera.Dockit.UIManagement.FunctionBuilder = Application.OpenForms.OfType(Of Pelvera.Dockit.UIManagement.FunctionBuilder)().FirstOrDefault()
+                                           If builder IsNot Nothing Then
+                                               preview = builder.Controls.Find(Pelvera.Dockit.UIManagement.Dialogs.bo.dxi(), True).Single().Text
+                                               builder.DialogResult = DialogResult.Cancel
+                                               Return
+                                           End If
+                                           Dim wizard As Pelvera.Dockit.AllList.UIManagement.Wizards.TaskWizardForm = Application.OpenForms.OfType(Of Pelvera.Dockit.AllList.UIManagement.Wizards.TaskWizardForm)().FirstOrDefault()
+                                           If wizard Is Nothing Then Return
+                                           ticks += 1
+                                           Select Case ticks
+                                               Case 1
+                                                   DirectCast(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView("UpdateColumnMapping")
+                                               Case 2
+                                                   Dim page As Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews.ColumnMapping = wizard.Controls.Find("ContainerPanel", True).Single().Controls.OfType(Of Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews.ColumnMapping)().Single()
+                                                   Dim emptyRow As ComboBox = page.ControlPanel.Controls.OfType(Of ComboBox)().Last(Function(combo) combo.Name.StartsWith("cbosource"))
+                                                   Dim saved As Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews.GroupingColumns = emptyRow.Items.OfType(Of Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews.GroupingColumns)().FirstOrDefault(Function(item) item.Display = "LEFT([Status],3)")
+                                                   listed = saved IsNot Nothing AndAlso saved.Group = "Use Function"
+                                                   If listed Then wizard.BeginInvoke(New Action(Sub() emptyRow.SelectedItem = saved))
+                                               Case 6
+                                                   wizard.DialogResult = DialogResult.Cancel
+                                           End Select
+                                       End Sub
+                timer.Start()
+                ListUpdater.Startup.Run({"Contacts", "LibraryTaskTypeName"})
+                timer.Stop()
+            End Using
+            Assert.True(listed)
+            Assert.Equal(Pelvera.Dockit.UIManagement.Dialogs.bo.bhj() & "LEFT([Status],3)", preview)
+        Finally
+            ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
+            ErrorLog.ActiveErrorLogWriter = Nothing
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
+            Try
+                Directory.Delete(root, True)
+            Catch
+            End Try
+        End Try
+    End Sub
+
 End Class
