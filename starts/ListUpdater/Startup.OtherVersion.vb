@@ -1,18 +1,22 @@
 ' The task types of 022's other-version task wizard (022_Pelvera/chain), opened by the same arguments as the others:
 '     ListUpdater.exe <task> <task type> [<action>]
-'         a type that TaskWizard/TaskWizardForm2 opens (TaskWizard.ListTaskTypeConstants: the list item update task and
-'         its stop, which get DocKitTaskNavigation/SetupTaskNavigator with the site and items pages SiteWizard/
-'         SiteConnectionView, ItemUpdateView; the SPQuery task, which gets DocKitTaskNavigation/UpdateTaskNavigator, the
-'         copy/move/synchronize pages of a saved task) opens that version's host TaskWizard.WizardBase in place of
-'         Wizards.TaskWizardManager.
+'         the batch task (TaskWizard.ListTaskTypeConstants.GetUpdateSPQuery, the model's batch type), whose host
+'         TaskWizard/TaskWizardForm2 gives DocKitTaskNavigation/UpdateTaskNavigator, the copy/move/synchronize pages of a
+'         saved task; the list item update and deletion tasks with one of that wizard's actions (TaskWizard.
+'         ActionTypeConstants GetUpdateListItem / StopGetUpdateListItem), which get DocKitTaskNavigation/
+'         SetupTaskNavigator with the site and items pages SiteWizard/SiteConnectionView, ItemUpdateView (without one,
+'         those types open Wizards.TaskWizardManager's quick wizard): they open that version's host TaskWizard.WizardBase
+'         in place of Wizards.TaskWizardManager.
 
 Partial Module Startup
 
-    ''' <summary>True when the task type is one that the other version's wizard (TaskWizard.WizardBase) opens.</summary>
-    Friend Function IsOtherVersionTaskType(ByVal taskType As String) As Boolean
-        Return taskType = TaskWizard.ListTaskTypeConstants.GetUpdateListItemTask OrElse
-               taskType = TaskWizard.ListTaskTypeConstants.StopGetUpdateListItemTask OrElse
-               taskType = TaskWizard.ListTaskTypeConstants.GetUpdateSPQuery
+    ''' <summary>True when the task type (and action) is one that the other version's wizard (TaskWizard.WizardBase) opens.</summary>
+    Friend Function IsOtherVersionTaskType(ByVal taskType As String, ByVal action As String) As Boolean
+        If taskType = TaskWizard.ListTaskTypeConstants.GetUpdateSPQuery Then Return True
+        Return (taskType = TaskWizard.ListTaskTypeConstants.GetUpdateListItemTask OrElse
+                taskType = TaskWizard.ListTaskTypeConstants.StopGetUpdateListItemTask) AndAlso
+               (action = TaskWizard.ActionTypeConstants.GetUpdateListItem OrElse
+                action = TaskWizard.ActionTypeConstants.StopGetUpdateListItem)
     End Function
 
     ''' <summary>Opens the task in the other version's wizard; True when it was finished (the task saved).</summary>

@@ -51,7 +51,7 @@ Partial Module Startup
             Return CopyTask(taskName, taskType, arguments(3))
         End If
         If IsResultsVerb(arguments) Then Return ShowTaskResults(taskName, taskType, arguments(3))
-        If arguments.Length <= 3 AndAlso IsOtherVersionTaskType(taskType) Then
+        If arguments.Length <= 3 AndAlso IsOtherVersionTaskType(taskType, If(arguments.Length = 3, arguments(2), String.Empty)) Then
             Return ShowOtherVersionWizard(taskName, taskType, If(arguments.Length = 3, arguments(2), String.Empty))
         End If
         If arguments.Length <= 3 Then

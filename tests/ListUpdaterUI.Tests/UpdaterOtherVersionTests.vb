@@ -14,7 +14,7 @@ Public Class UpdaterOtherVersionTests
 
     ''' <summary>
     ''' Job 3, copy/move files into a library with metadata from a lookup file: a saved copy-and-move task opened with the
-    ''' SPQuery task type shows the update navigator's summary page, and Next goes on to the lookup page of its copy action.
+    ''' batch task type shows the update navigator's summary page, and Next goes on to the lookup page of its copy action.
     ''' </summary>
     <Fact>
     Public Sub SavedCopyAndMoveTaskOpensOnItsSummaryAndGoesOnToTheLookupPage()
@@ -27,7 +27,7 @@ Public Class UpdaterOtherVersionTests
                 task.BaseActionType = BaseActionType.CopyAndMoveFolderFilesToDocLibrary
                 Assert.True(task.Save(True))
             End Sub,
-            {"CopyReports", "GetUpdateSPQuery"}, "TaskWizardForm2",
+            {"CopyReports", "AllListUpdatingBatchMode"}, "TaskWizardForm2",
             Sub(wizard, container)
                 pages.Add(container.Controls(0).GetType().Name)
                 finishOn = wizard.Controls.Find("FinishButton", True).Single().Enabled
@@ -49,7 +49,7 @@ Public Class UpdaterOtherVersionTests
         InDataFolder(
             Sub()
             End Sub,
-            {"UpdateItems", "GetUpdateListItemTask", "GetUpdateListItem"}, "TaskWizardForm2",
+            {"UpdateItems", "AllListUpdatingTask", "GetUpdateListItem"}, "TaskWizardForm2",
             Sub(wizard, container)
                 pages.Add(container.Controls(0).GetType().Name)
                 DirectCast(wizard.Controls.Find("NextButton", True).Single(), Button).PerformClick()
@@ -164,7 +164,7 @@ Public Class UpdaterOtherVersionTests
     End Function
 
     ''' <summary>The site's web as a connection hands it on: 032's request manager (behind its request-parity check).</summary>
-    Private Shared Function ConnectWeb(ByVal siteUrl As String) As Pelvera.SharePoint.Remoting.SPWeb
+    Friend Shared Function ConnectWeb(ByVal siteUrl As String) As Pelvera.SharePoint.Remoting.SPWeb
         Const flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.IgnoreCase
         Dim managerType As Type = GetType(Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager)
         Dim manager As Object = Activator.CreateInstance(managerType, True)

@@ -15,7 +15,7 @@ Namespace DocKitTaskNavigation
 
     Public Class SetupTaskNavigator
         Inherits NavigatorBase
-        Implements ITaskWizardNavigator
+        Implements ITaskWizardNavigator, Pelvera.Dockit.AllList.UIManagement.ITaskContext
 
 #Region "Memeber Derline"
 
@@ -30,7 +30,7 @@ Namespace DocKitTaskNavigation
             Me._TaskSettings = taskSettings
         End Sub
 
-        Public Property TaskSettings() As TaskSettings Implements ITaskWizardNavigator.TaskSettings
+        Public Property TaskSettings() As TaskSettings Implements ITaskWizardNavigator.TaskSettings, Pelvera.Dockit.AllList.UIManagement.ITaskContext.TaskSettings
             Get
                 Return _TaskSettings
             End Get
@@ -39,7 +39,7 @@ Namespace DocKitTaskNavigation
             End Set
         End Property
 
-        Public Property SourceWeb() As RemoteWeb Implements ITaskWizardNavigator.SourceWeb
+        Public Property SourceWeb() As RemoteWeb Implements ITaskWizardNavigator.SourceWeb, Pelvera.Dockit.AllList.UIManagement.ITaskContext.SourceWeb
             Get
                 Return spSourceWeb
             End Get
@@ -48,7 +48,7 @@ Namespace DocKitTaskNavigation
             End Set
         End Property
 
-        Public Property DestinationWeb() As RemoteWeb Implements ITaskWizardNavigator.DestinationWeb
+        Public Property DestinationWeb() As RemoteWeb Implements ITaskWizardNavigator.DestinationWeb, Pelvera.Dockit.AllList.UIManagement.ITaskContext.DestinationWeb
             Get
                 Return spDestinationWeb
             End Get
@@ -57,13 +57,13 @@ Namespace DocKitTaskNavigation
             End Set
         End Property
 
-        Public ReadOnly Property SourceCredential() As ICredentials Implements ITaskWizardNavigator.SourceCredential
+        Public ReadOnly Property SourceCredential() As ICredentials Implements ITaskWizardNavigator.SourceCredential, Pelvera.Dockit.AllList.UIManagement.ITaskContext.SourceCredential
             Get
                 Return spSourceWeb.RequestManager.GetCredential
             End Get
         End Property
 
-        Public ReadOnly Property DestinationCredential() As ICredentials Implements ITaskWizardNavigator.DestinationCredential
+        Public ReadOnly Property DestinationCredential() As ICredentials Implements ITaskWizardNavigator.DestinationCredential, Pelvera.Dockit.AllList.UIManagement.ITaskContext.DestinationCredential
             Get
                 Return spDestinationWeb.RequestManager.GetCredential
             End Get
@@ -234,7 +234,7 @@ Namespace DocKitTaskNavigation
 
 #Region "ITaskWizardNavigator Members"
         Private _HasDocKITServices As Boolean
-        Public Property HasDocKITServices() As Boolean Implements ITaskWizardNavigator.HasDocKITServices
+        Public Property HasDocKITServices() As Boolean Implements ITaskWizardNavigator.HasDocKITServices, Pelvera.Dockit.AllList.UIManagement.ITaskContext.HasDocKITServices
             Get
                 Return Me._HasDocKITServices
             End Get
@@ -244,7 +244,7 @@ Namespace DocKitTaskNavigation
         End Property
 
         Private _ConnectedList As ConnectedList
-        Public Property ConnectedList() As ConnectedList Implements ITaskWizardNavigator.ConnectedList
+        Public Property ConnectedList() As ConnectedList Implements ITaskWizardNavigator.ConnectedList, Pelvera.Dockit.AllList.UIManagement.ITaskContext.ConnectedList
             Get
                 Return Me._ConnectedList
             End Get

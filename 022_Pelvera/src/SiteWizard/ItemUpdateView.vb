@@ -159,10 +159,10 @@ Namespace SiteWizard
             Try
                 ControlInvoker.FreeMemory(IntPtr.Zero)
                 Me.Refresh()
-                ' ParentForm must be a TaskWizardForm, or the cast throws. The outer handler logs
+                ' ParentForm must be a TaskWizardForm2, or the cast throws. The outer handler logs
                 ' that error.
-                Me.isNewTask = CType(Me.ParentForm, TaskWizardForm).WizardBaseObject.IsNewTask
-                Me.m_credential = CType(Me.ParentForm, TaskWizardForm).Credential
+                Me.isNewTask = CType(Me.ParentForm, TaskWizardForm2).WizardBaseObject.IsNewTask
+                Me.m_credential = CType(Me.ParentForm, TaskWizardForm2).Credential
                 Try
                     ControlInvoker.FreeMemory(IntPtr.Zero)
                     Me.Refresh()

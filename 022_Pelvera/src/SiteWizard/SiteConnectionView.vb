@@ -218,7 +218,7 @@ Namespace SiteWizard
             End If
             sourceSiteUrl = URLTextBox.Text
             If processValidate Then
-                DirectCast(Me.ParentForm, TaskWizard.TaskWizardForm).WizardBaseObject.IsNewTask = True
+                DirectCast(Me.ParentForm, TaskWizard.TaskWizardForm2).WizardBaseObject.IsNewTask = True
                 ' This process name must match the one tested in ValidateList exactly. With any
                 ' other name ProcessStart is raised but nothing connects.
                 processStatusUpdater.StartProcess(Me, "Creating web...", Nothing)
@@ -232,7 +232,7 @@ Namespace SiteWizard
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Error_Title_SiteValidation, IncorrectUrl, URLTextBox.Text, errorWhileValidating)
                 End If
             ElseIf Me.IsDirty Then
-                DirectCast(Me.ParentForm, TaskWizard.TaskWizardForm).WizardBaseObject.IsNewTask = True
+                DirectCast(Me.ParentForm, TaskWizard.TaskWizardForm2).WizardBaseObject.IsNewTask = True
                 processStatusUpdater.StartProcess(Me, "", Nothing)
                 If errorWhileValidating = String.Empty Then
                     URLTextBox.Tag = SPWeb.Url
@@ -248,7 +248,7 @@ Namespace SiteWizard
                 End If
             End If
             ' Later wizard steps take this credential from the form.
-            DirectCast(Me.ParentForm, TaskWizard.TaskWizardForm).Credential = _credentials
+            DirectCast(Me.ParentForm, TaskWizard.TaskWizardForm2).Credential = _credentials
             Cursor.Current = Cursors.Default
 
             Return URLTextBox.Tag <> "" Or (processValidate = False And Me.IsDirty = False)
