@@ -34,6 +34,7 @@ Public Class QuickUpdateChainTests
                                 Dim values As MetadataOptionsDialog = open.OfType(Of MetadataOptionsDialog)().FirstOrDefault()
                                 Dim people As Form = open.FirstOrDefault(Function(f) TypeOf f Is Pelvera.SharePoint.Remoting.UI.PeoplePickerDialog)
                                 Dim conditions As UpdateConditionsDialog = open.OfType(Of UpdateConditionsDialog)().FirstOrDefault()
+                                Dim picker As CredentialDialogs.ItemSelectionForm = open.OfType(Of CredentialDialogs.ItemSelectionForm)().FirstOrDefault()
                                 If state = 0 AndAlso wizard IsNot Nothing Then
                                     state = 1
                                     Dim container As Control = wizard.Controls.Find("ContainerPanel", True).Single()
@@ -48,20 +49,33 @@ Public Class QuickUpdateChainTests
                                     nextButton.PerformClick()
                                     Dim items As SiteWizard.ItemUpdateView = container.Controls.OfType(Of SiteWizard.ItemUpdateView)().Single(Function(c) c.Visible)
                                     shown.Add(items.GetType().Name & " new " & Field(Of Boolean)(items, "isNewTask"))
-                                    ' What the items page's connect (behind the parity check) and the item picker's choice of
-                                    ' the list give: the web, and the picked list; then the page's two commands past their connect.
+                                    ' What the items page's connect (behind the parity check) gives: the web; then the page's
+                                    ' commands past their connect: the item picker, the new values, the conditions.
                                     GetType(SiteWizard.ItemUpdateView).GetField("m_Web", Flags).SetValue(items, web)
                                     GetType(SiteWizard.ItemUpdateView).GetField("m_ConnectedSiteURL", Flags).SetValue(items, siteUrl)
-                                    Dim picker As Object = Field(Of Object)(items, "m_SourceTree")
-                                    picker.GetType().GetProperty("ObjectType").SetValue(picker, Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SPList)
-                                    picker.GetType().GetProperty("RemoteObject").SetValue(picker, web.Lists.Cast(Of Pelvera.SharePoint.Remoting.SPList)().First(Function(l) l.Title = "Projects"))
+                                    state = 7
                                     wizard.BeginInvoke(New MethodInvoker(
                                         Sub()
+                                            GetType(SiteWizard.ItemUpdateView).GetMethod("SaveToTaskSettings", Flags).Invoke(items, Nothing)
+                                            state = 1
                                             GetType(SiteWizard.ItemUpdateView).GetMethod("ShowMetadataEditor", Flags).Invoke(items, Nothing)
                                             state = 4
                                             GetType(SiteWizard.ItemUpdateView).GetMethod("ShowConditionEditor", Flags).Invoke(items, {"Update"})
                                             state = 6
                                         End Sub))
+                                ElseIf state = 7 AndAlso picker IsNot Nothing Then
+                                    ' The item picker on the task's site: its list menu, and the task's list picked there.
+                                    Dim lists As ToolStripDropDownButton = Field(Of ToolStripDropDownButton)(picker, "ListDropDownMenuButton")
+                                    If lists.DropDownItems.Count = 0 AndAlso ticks < 50 Then
+                                        ticks += 1
+                                        Return
+                                    End If
+                                    state = 8
+                                    ticks = 0
+                                    shown.Add("picker " & Field(Of ToolStripTextBox)(picker, "SourceWebTextBox").Text & " " & String.Join(",", lists.DropDownItems.Cast(Of ToolStripItem)().Select(Function(item) item.Text)))
+                                    lists.DropDownItems.Cast(Of ToolStripItem)().First(Function(item) item.Text = "Projects").PerformClick()
+                                    shown.Add("picked list " & (picker.ObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.List))
+                                    Field(Of Button)(picker, "OK_Button").PerformClick()
                                 ElseIf state = 1 AndAlso values IsNot Nothing Then
                                     Dim combo As ComboBox = Field(Of ComboBox)(values, "FieldNameComboBox")
                                     If combo.Items.Count = 0 AndAlso ticks < 50 Then
@@ -102,7 +116,7 @@ Public Class QuickUpdateChainTests
                     timer.Stop()
                 End Using
             End Sub)
-        Assert.Equal({"ItemUpdateView new True", "values True", "people People Picker Dialog", "UpdateConditionsDialog"}, shown)
+        Assert.Equal({"ItemUpdateView new True", "picker /sites/updater Projects", "picked list True", "values True", "people People Picker Dialog", "UpdateConditionsDialog"}, shown)
     End Sub
 
     Private Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T

@@ -239,7 +239,7 @@ Partial Class ItemSelectionForm
         '
         Me.SourceViewOptions.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
         Me.SourceViewOptions.DropDown = Me.SourceViewList
-        Me.SourceViewOptions.Image = My.Resources.View
+        Me.SourceViewOptions.Image = My.Resources.Resources.View
         Me.SourceViewOptions.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.SourceViewOptions.Name = "SourceViewOptions"
         Me.SourceViewOptions.Size = New System.Drawing.Size(100, 22)

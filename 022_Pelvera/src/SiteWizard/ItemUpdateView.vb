@@ -459,7 +459,7 @@ Namespace SiteWizard
 
             ' Only a list sets m_connectedList. For any other object type, the previous value is
             ' kept.
-            If Me.m_remoteObjectType = RemoteObjectType.SPList Then
+            If Me.m_remoteObjectType = RemoteObjectType.List Then
 
                 Me.m_connectedList = CType(Me.remoteObject, ConnectedList)
 
@@ -615,7 +615,7 @@ Namespace SiteWizard
                 Try
                     ' The editor opens only for a list or webs object. For any other type, no
                     ' dialog is shown and nothing is reported.
-                    If Me.m_remoteObjectType = RemoteObjectType.SPList Or Me.m_remoteObjectType = RemoteObjectType.Webs Then
+                    If Me.m_remoteObjectType = RemoteObjectType.List Or Me.m_remoteObjectType = RemoteObjectType.Webs Then
                         If Not wizardBaseObject.ConnectedList Is Nothing Then
                             newMetadata = New MetadataUpdateForm(wizardBaseObject.SourceWeb, wizardBaseObject.ConnectedList, Me._tasksettings, Me.Navigator, Me.m_credential)
                         Else

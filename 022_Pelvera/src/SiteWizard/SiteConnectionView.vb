@@ -26,7 +26,7 @@ Namespace SiteWizard
         Dim Provider As StsProvider = Nothing
         Private authenticationMode As SPAuthenticationMode = Nothing
         Private TaskSettings As TaskSettings
-        Private selectionForm As New ItemSelectionForm()
+        Private selectionForm As New CredentialDialogs.ItemSelectionForm()
         Dim processValidate As Boolean = True
         Public Sub New(ByVal CopySiteBaseXmlDocument As String, ByVal taskSetting As TaskSettings)
             MyBase.New(CopySiteBaseXmlDocument)
