@@ -13,12 +13,13 @@ Public Class QuickUpdateChainTests
     Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
     ''' <summary>
-    ''' The site page's Next reaches the items page, which loads from its host (the items grids bound to the task's
-    ''' items); its "new values" command opens the metadata dialog on the task's list, whose "Modified By" column opens
-    ''' the people picker, and its conditions command opens the update conditions dialog.
+    ''' The site page's Next reaches the items page, which reads its host (a new task); its item picker
+    ''' (CredentialDialogs/ItemSelectionForm) lists the site's lists and picks the task's; the "new values" dialog opens on
+    ''' that list, its "Modified By" column opens the people picker; the conditions dialog opens; the last page names the
+    ''' task and Finish saves it with the site and account of the site page.
     ''' </summary>
     <Fact>
-    Public Sub SitePageGoesOnToTheItemsPageWhoseValuesAndConditionsDialogsOpenOnTheList()
+    Public Sub QuickTaskGoesFromTheSitePageThroughItsItemsDialogsToASavedTask()
         Dim shown As New List(Of String)
         InStandIn(
             Sub(siteUrl, web)
@@ -100,8 +101,17 @@ Public Class QuickUpdateChainTests
                                     shown.Add(conditions.GetType().Name)
                                     conditions.DialogResult = DialogResult.Cancel
                                 ElseIf state = 6 AndAlso wizard IsNot Nothing Then
+                                    ' On to the last page, which names the task; Finish saves it.
                                     timer.Stop()
-                                    wizard.DialogResult = DialogResult.OK
+                                    DirectCast(wizard.Controls.Find("NextButton", True).Single(), Button).PerformClick()
+                                    wizard.Controls.Find("txtExportTaskName", True).Single().Text = "QuickItems"
+                                    Dim finish As Button = DirectCast(wizard.Controls.Find("FinishButton", True).Single(), Button)
+                                    shown.Add("finish " & finish.Enabled)
+                                    finish.PerformClick()
+                                    If wizard.Visible AndAlso wizard.DialogResult <> DialogResult.OK Then
+                                        shown.Add("not saved")
+                                        wizard.DialogResult = DialogResult.Cancel
+                                    End If
                                 End If
                             Catch ex As Exception
                                 shown.Add(ex.ToString())
@@ -112,11 +122,14 @@ Public Class QuickUpdateChainTests
                             End Try
                         End Sub
                     timer.Start()
-                    ListUpdater.Startup.Run({"QuickItems", "AllListUpdatingTask", "GetUpdateListItem"})
+                    shown.Add("saved " & ListUpdater.Startup.Run({"QuickItems", "AllListUpdatingTask", "GetUpdateListItem"}))
                     timer.Stop()
                 End Using
+                ' The saved task keeps the site and the account of the site page.
+                Dim saved As String = File.ReadAllText(Path.Combine(Pelvera.DMS.TaskManager.TasksFolderPath, "QuickItems", "Details.XML"))
+                shown.Add("site " & (saved.Contains(web.Url) AndAlso saved.Contains("TEST\admin")))
             End Sub)
-        Assert.Equal({"ItemUpdateView new True", "picker /sites/updater Projects", "picked list True", "values True", "people People Picker Dialog", "UpdateConditionsDialog"}, shown)
+        Assert.Equal({"ItemUpdateView new True", "picker /sites/updater Projects", "picked list True", "values True", "people People Picker Dialog", "UpdateConditionsDialog", "finish True", "saved True", "site True"}, shown)
     End Sub
 
     Private Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T

@@ -16,6 +16,16 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
             return TaskSettingsFactory(taskName, taskType);
         }
 
+        /// <summary>
+        /// TaskWizard/TaskWizardForm(2): the hosts' Finish saves the task with Save(), which this model writes as
+        /// Save(bool) (the other version's override of Save() is out: Model/TaskSettings.2.cs); without it only the
+        /// task's name and type were written.
+        /// </summary>
+        public override bool Save()
+        {
+            return Save(true);
+        }
+
         /// <summary>TaskWizard/TaskWizardForm: sets the action type.</summary>
         public void VmWtYZ(BaseActionType actionType)
         {
