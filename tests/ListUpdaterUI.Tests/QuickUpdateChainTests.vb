@@ -14,7 +14,7 @@ Public Class QuickUpdateChainTests
 
     ''' <summary>
     ''' The site page's Next reaches the items page, which reads its host (a new task); its item picker
-    ''' (CredentialDialogs/ItemSelectionForm) lists the site's lists and picks the task's; the "new values" dialog opens on
+    ''' (CredentialDialogs/ItemSelectionForm) lists the site's lists, picks the task's and shows its item; the "new values" dialog opens on
     ''' that list, its "Modified By" column opens the people picker; the conditions dialog opens; the last page names the
     ''' task and Finish saves it with the site and account of the site page.
     ''' </summary>
@@ -76,6 +76,16 @@ Public Class QuickUpdateChainTests
                                     shown.Add("picker " & Field(Of ToolStripTextBox)(picker, "SourceWebTextBox").Text & " " & String.Join(",", lists.DropDownItems.Cast(Of ToolStripItem)().Select(Function(item) item.Text)))
                                     lists.DropDownItems.Cast(Of ToolStripItem)().First(Function(item) item.Text = "Projects").PerformClick()
                                     shown.Add("picked list " & (picker.ObjectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.List))
+                                    state = 9
+                                ElseIf state = 9 AndAlso picker IsNot Nothing Then
+                                    ' The picked list's tree, and its items once the list node is selected.
+                                    Dim tree As TreeView = Field(Of TreeView)(picker, "SourceTreeView")
+                                    Dim entries As ListView = Field(Of ListView)(picker, "SourceListView")
+                                    ticks += 1
+                                    If tree.Nodes.Count > 0 AndAlso tree.SelectedNode Is Nothing Then tree.SelectedNode = tree.Nodes(0)
+                                    If entries.Items.Count = 0 AndAlso ticks < 50 Then Return
+                                    shown.Add("tree " & tree.Nodes(0).Text & " " & entries.Items(0).Text)
+                                    state = 10
                                     Field(Of Button)(picker, "OK_Button").PerformClick()
                                 ElseIf state = 1 AndAlso values IsNot Nothing Then
                                     Dim combo As ComboBox = Field(Of ComboBox)(values, "FieldNameComboBox")
@@ -129,7 +139,7 @@ Public Class QuickUpdateChainTests
                 Dim saved As String = File.ReadAllText(Path.Combine(Pelvera.DMS.TaskManager.TasksFolderPath, "QuickItems", "Details.XML"))
                 shown.Add("site " & (saved.Contains(web.Url) AndAlso saved.Contains("TEST\admin")))
             End Sub)
-        Assert.Equal({"ItemUpdateView new True", "picker /sites/updater Projects", "picked list True", "values True", "people People Picker Dialog", "UpdateConditionsDialog", "finish True", "saved True", "site True"}, shown)
+        Assert.Equal({"ItemUpdateView new True", "picker /sites/updater Projects", "picked list True", "tree Projects Alpha", "values True", "people People Picker Dialog", "UpdateConditionsDialog", "finish True", "saved True", "site True"}, shown)
     End Sub
 
     Private Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T
@@ -140,7 +150,7 @@ Public Class QuickUpdateChainTests
 
     ''' <summary>
     ''' Runs the check in a data folder of its own with the SharePoint stand-in serving one site with a list
-    ''' (Projects), and hands it the site's address and its web as a connection gives it.
+    ''' (Projects, one item), and hands it the site's address and its web as a connection gives it.
     ''' </summary>
     Private Shared Sub InStandIn(ByVal check As Action(Of String, Pelvera.SharePoint.Remoting.SPWeb))
         Dim root As String = Path.Combine(Path.GetTempPath(), "allListQuick_" & Guid.NewGuid().ToString("N"))
@@ -158,6 +168,12 @@ Public Class QuickUpdateChainTests
             Microsoft.SharePoint.Client.StandIn.SiteStore.CreateList(Microsoft.SharePoint.Client.StandIn.SiteStore.EnsureWeb(siteUrl, "Updater", "TEST\admin"), "Projects", 100).Save()
             File.WriteAllText(Path.Combine(Microsoft.SharePoint.Client.StandIn.SiteStore.HostFolder("127.0.0.1"), SharePointServer.Authenticator.AccountsFile),
                 "[{""LoginName"":""TEST\\admin"",""Password"":""admin-pw"",""Provider"":""windows""}]")
+            Using context As New Microsoft.SharePoint.Client.ClientContext(siteUrl)
+                Dim item As Microsoft.SharePoint.Client.ListItem = context.Web.Lists.GetByTitle("Projects").AddItem(New Microsoft.SharePoint.Client.ListItemCreationInformation())
+                item("Title") = "Alpha"
+                item.Update()
+                context.ExecuteQuery()
+            End Using
             server.Start()
             check(siteUrl, UpdaterOtherVersionTests.ConnectWeb(siteUrl))
         Finally

@@ -61,8 +61,8 @@ Public Class UpdaterOtherVersionTests
     ''' <summary>
     ''' Job 2, the items of a quick update task: the start opens the quick wizard for a saved task on a site of the
     ''' SharePoint stand-in; past the account page (another account), the items page's "add items to update" opens the item
-    ''' picker (Dialogs.SelectItemsDialog) on the task's site, on its update tab only (an update task), with the site's
-    ''' lists to pick from; cancelling it leaves the page's items as they were.
+    ''' picker (Dialogs.SelectItemsDialog) on the task's site, on its update tab only (an update task), its tree
+    ''' on the task's list; cancelling it leaves the page's items as they were.
     ''' </summary>
     <Fact>
     Public Sub QuickWizardOpensTheItemPickerOnTheTasksSite()
@@ -121,11 +121,11 @@ Public Class UpdaterOtherVersionTests
                                                                                             shown.Add("items " & items.UpdateItemsDataGridView.Rows.Count)
                                                                                             state = 3
                                                                                         End Sub))
-                                               ElseIf state = 1 AndAlso picker IsNot Nothing AndAlso (picker.SourceListView.Items.Count > 0 OrElse ticks > 50) Then
+                                               ElseIf state = 1 AndAlso picker IsNot Nothing AndAlso (picker.SourceTreeView.Nodes.Count > 0 OrElse ticks > 50) Then
                                                    state = 2
                                                    shown.Add(picker.SourceWebTextBox.Text)
                                                    shown.Add(String.Join(",", picker.DestinationTabControl.TabPages.Cast(Of TabPage)().Select(Function(tab) tab.Name)))
-                                                   shown.Add(String.Join(",", picker.SourceListView.Items.Cast(Of ListViewItem)().Select(Function(item) item.Text)))
+                                                   shown.Add(String.Join(",", picker.SourceTreeView.Nodes.Cast(Of TreeNode)().Select(Function(node) node.Text)))
                                                    picker.DialogResult = DialogResult.Cancel
                                                ElseIf state = 1 AndAlso picker IsNot Nothing Then
                                                    ticks += 1

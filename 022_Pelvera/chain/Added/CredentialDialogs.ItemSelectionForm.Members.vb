@@ -19,6 +19,29 @@ Namespace CredentialDialogs
         Private Const UpdateAction As String = "Update"
         Private Const DeleteAction As String = "Delete"
 
+        Private m_handlersJoined As Boolean
+
+        ''' <summary>
+        ''' Joins the form's handlers that carry no Handles clause and that no line of the form hooks (each to the event
+        ''' its name and signature give): the grid order buttons, the source tree's focus and selection, the browse level
+        ''' menu, the folder address box, and the close that clears its shown flag.
+        ''' </summary>
+        Private Sub JoinHandlers(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+            ' The dialog is shown again and again (its page keeps one); its handlers are joined once.
+            If m_handlersJoined Then Return
+            m_handlersJoined = True
+            AddHandler Me.FormClosed, AddressOf OnDialogClosed
+            AddHandler MoveUpButton.Click, AddressOf MoveItemUp
+            AddHandler MoveTopButton.Click, AddressOf MoveItemToTop
+            AddHandler MoveLastButton.Click, AddressOf MoveItemToLast
+            AddHandler MoveDownButton.Click, AddressOf MoveItemDown
+            AddHandler SourceTreeView.Enter, AddressOf SourceTreeEnter
+            AddHandler SourceTreeView.Leave, AddressOf SourceTreeLeave
+            AddHandler SourceTreeView.AfterSelect, AddressOf SourceTreeAfterSelect
+            AddHandler SourceBrowseLevelOptions.DropDownItemClicked, AddressOf BrowseLevelItemClicked
+            AddHandler FolderUrlTextBox.TextChanged, AddressOf FolderUrlTextChanged
+        End Sub
+
         Private Sub PopulateSelectedItemstoRules()
             AddSelectedItems(UpdateAction)
         End Sub
@@ -87,9 +110,10 @@ Namespace CredentialDialogs
             Return web.GetRootWeb(web)
         End Function
 
+        ''' <summary>The list's full address (the picker's tree opens the picked list by it).</summary>
         <Extension()>
         Public Function Url(ByVal list As SPList) As String
-            Return list.ServerRelativeUrl
+            Return list.AbsoluteUrl
         End Function
 
         <Extension()>
@@ -102,7 +126,7 @@ Namespace CredentialDialogs
         Public Function GetListByName(ByVal web As SPWeb, ByVal url As String, ByRef type As RemoteObjectType) As Object
             Dim path As String = url.TrimEnd("/"c)
             For Each list As SPList In web.Lists
-                If String.Equals(list.ServerRelativeUrl.TrimEnd("/"c), path, StringComparison.OrdinalIgnoreCase) OrElse
+                If String.Equals(list.OriginalServerRelativeUrl.TrimEnd("/"c), path, StringComparison.OrdinalIgnoreCase) OrElse
                    String.Equals(list.AbsoluteUrl.TrimEnd("/"c), path, StringComparison.OrdinalIgnoreCase) Then
                     type = RemoteObjectType.List
                     Return list

@@ -49,6 +49,12 @@ Namespace Pelvera.SharePoint.Remoting
                 Me.m_originalServerRelativeUrl = rootFolder
                 Me.m_serverRelativeUrl = rootFolder.Substring(0, Math.Max(rootFolder.LastIndexOf("/"c), 0))
                 If Me.m_serverRelativeUrl.Length = 0 Then Me.m_serverRelativeUrl = "/"
+                ' And its full address, as LoadList builds it (the object search matches a list by it).
+                If ParentWeb.Url.EndsWith(Me.m_webFullUrl, True, System.Globalization.CultureInfo.InvariantCulture) Then
+                    Me.m_absoluteUrl = ParentWeb.Url.Remove(ParentWeb.Url.LastIndexOf(Me.m_webFullUrl, StringComparison.InvariantCultureIgnoreCase)) + rootFolder
+                Else
+                    Me.m_absoluteUrl = ParentWeb.Url + rootFolder
+                End If
             End If
             If listXml("Fields") IsNot Nothing Then LoadFields(listXml)
         End Sub
