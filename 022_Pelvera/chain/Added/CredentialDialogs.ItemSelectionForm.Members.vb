@@ -50,7 +50,7 @@ Namespace CredentialDialogs
             AddSelectedItems(DeleteAction)
         End Sub
 
-        ''' <summary>Adds the picked folders, documents and calendar entries; one that the list refuses is logged.</summary>
+        ''' <summary>Adds the picked items (the tree's node or the list's selected entries); one that the list refuses is logged.</summary>
         Private Sub AddSelectedItems(ByVal action As String)
             Dim picked As New List(Of SPTreeNode)
             If m_isTreeSelection Then
@@ -60,15 +60,11 @@ Namespace CredentialDialogs
                     If TypeOf item.Tag Is SPTreeNode Then picked.Add(CType(item.Tag, SPTreeNode))
                 Next
             End If
+            ' The add buttons have already refused a workflow or rule node (the only kinds this form refuses).
             For Each node As SPTreeNode In picked
-                Select Case node.SharePointTreeNodeType
-                    Case SPTreeNodeType.Folder, SPTreeNodeType.Document, SPTreeNodeType.Calendar
-                        If Not CBool(Me.Invoke(New PathMatcher(AddressOf m_settings.DestinationsToUpdate.Add), New Object() {node.SharePointItemUrl, node.Text, action})) Then
-                            ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, BaseTitle.Removealreadyexists, node.SharePointItemUrl)
-                        End If
-                    Case Else
-                        ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, BaseTitle.unknown, node.SharePointItemUrl, node.SharePointTreeNodeType)
-                End Select
+                If Not CBool(Me.Invoke(New PathMatcher(AddressOf m_settings.DestinationsToUpdate.Add), New Object() {node.SharePointItemUrl, node.Text, action})) Then
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, BaseTitle.Removealreadyexists, node.SharePointItemUrl)
+                End If
             Next
         End Sub
 
