@@ -14,7 +14,7 @@ Public Class UpdaterOtherVersionTests
 
     ''' <summary>
     ''' Job 3, copy/move files into a library with metadata from a lookup file: a saved copy-and-move task opened with the
-    ''' SPQuery task type shows the update navigator's summary page, and Next goes on to the lookup page of its copy action.
+    ''' batch task type shows the update navigator's summary page, and Next goes on to the lookup page of its copy action.
     ''' </summary>
     <Fact>
     Public Sub SavedCopyAndMoveTaskOpensOnItsSummaryAndGoesOnToTheLookupPage()
@@ -27,7 +27,7 @@ Public Class UpdaterOtherVersionTests
                 task.BaseActionType = BaseActionType.CopyAndMoveFolderFilesToDocLibrary
                 Assert.True(task.Save(True))
             End Sub,
-            {"CopyReports", "GetUpdateSPQuery"}, "TaskWizardForm2",
+            {"CopyReports", "AllListUpdatingBatchMode"}, "TaskWizardForm2",
             Sub(wizard, container)
                 pages.Add(container.Controls(0).GetType().Name)
                 finishOn = wizard.Controls.Find("FinishButton", True).Single().Enabled
@@ -49,7 +49,7 @@ Public Class UpdaterOtherVersionTests
         InDataFolder(
             Sub()
             End Sub,
-            {"UpdateItems", "GetUpdateListItemTask", "GetUpdateListItem"}, "TaskWizardForm2",
+            {"UpdateItems", "AllListUpdatingTask", "GetUpdateListItem"}, "TaskWizardForm2",
             Sub(wizard, container)
                 pages.Add(container.Controls(0).GetType().Name)
                 DirectCast(wizard.Controls.Find("NextButton", True).Single(), Button).PerformClick()
@@ -61,8 +61,8 @@ Public Class UpdaterOtherVersionTests
     ''' <summary>
     ''' Job 2, the items of a quick update task: the start opens the quick wizard for a saved task on a site of the
     ''' SharePoint stand-in; past the account page (another account), the items page's "add items to update" opens the item
-    ''' picker (Dialogs.SelectItemsDialog) on the task's site, on its update tab only (an update task), with the site's
-    ''' lists to pick from; cancelling it leaves the page's items as they were.
+    ''' picker (Dialogs.SelectItemsDialog) on the task's site, on its update tab only (an update task), its tree
+    ''' on the task's list; cancelling it leaves the page's items as they were.
     ''' </summary>
     <Fact>
     Public Sub QuickWizardOpensTheItemPickerOnTheTasksSite()
@@ -121,11 +121,11 @@ Public Class UpdaterOtherVersionTests
                                                                                             shown.Add("items " & items.UpdateItemsDataGridView.Rows.Count)
                                                                                             state = 3
                                                                                         End Sub))
-                                               ElseIf state = 1 AndAlso picker IsNot Nothing AndAlso (picker.SourceListView.Items.Count > 0 OrElse ticks > 50) Then
+                                               ElseIf state = 1 AndAlso picker IsNot Nothing AndAlso (picker.SourceTreeView.Nodes.Count > 0 OrElse ticks > 50) Then
                                                    state = 2
                                                    shown.Add(picker.SourceWebTextBox.Text)
                                                    shown.Add(String.Join(",", picker.DestinationTabControl.TabPages.Cast(Of TabPage)().Select(Function(tab) tab.Name)))
-                                                   shown.Add(String.Join(",", picker.SourceListView.Items.Cast(Of ListViewItem)().Select(Function(item) item.Text)))
+                                                   shown.Add(String.Join(",", picker.SourceTreeView.Nodes.Cast(Of TreeNode)().Select(Function(node) node.Text)))
                                                    picker.DialogResult = DialogResult.Cancel
                                                ElseIf state = 1 AndAlso picker IsNot Nothing Then
                                                    ticks += 1
@@ -164,7 +164,7 @@ Public Class UpdaterOtherVersionTests
     End Function
 
     ''' <summary>The site's web as a connection hands it on: 032's request manager (behind its request-parity check).</summary>
-    Private Shared Function ConnectWeb(ByVal siteUrl As String) As Pelvera.SharePoint.Remoting.SPWeb
+    Friend Shared Function ConnectWeb(ByVal siteUrl As String) As Pelvera.SharePoint.Remoting.SPWeb
         Const flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.IgnoreCase
         Dim managerType As Type = GetType(Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager)
         Dim manager As Object = Activator.CreateInstance(managerType, True)
