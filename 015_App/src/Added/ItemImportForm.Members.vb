@@ -1,5 +1,5 @@
 ' The items editor's (ItemImport.ItemImportForm) own state that its eight files use and none declares: the connected
-' source web handed in by the export-items page, the site reached through the request manager, the chosen view,
+' source web (handed in by the export-items page or reached through the request manager), the chosen view,
 ' and the search queries of its search tab.
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
@@ -8,9 +8,22 @@ Namespace ItemImport
 
 Partial Public Class ItemImportForm
 
-    Private _sourceWeb As SourceSiteContext
     Private _siteConnector As HttpRequestManager
     Private _siteContext As SPWeb
+
+    ''' <summary>
+    ''' The connected source web, one value under the editor's two names: the web the export-items page hands in
+    ''' (SourceWeb), which the editor's Shown reads as the connected site (its server's search controls), and the one
+    ''' Go connects to.
+    ''' </summary>
+    Private Property _sourceWeb As SourceSiteContext
+        Get
+            Return _siteContext
+        End Get
+        Set(ByVal value As SourceSiteContext)
+            _siteContext = value
+        End Set
+    End Property
     Private _selectedView As ExportItems.SourceViewMenuItem
     Private _searchRequest As Search.Query
     Private _basicSearch As Search.Query

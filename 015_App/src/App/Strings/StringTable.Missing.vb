@@ -918,8 +918,9 @@ Partial Friend NotInheritable Class StringTable
     Friend Shared Function DecodeAt35420Len12() As String
         Return NameOf(DecodeAt35420Len12)
     End Function
+    ''' <summary>The items editor's tree context id (ItemImportForm's designer makes a Guid of it): the empty Guid.</summary>
     Friend Shared Function DecodeAt35630Len72() As String
-        Return NameOf(DecodeAt35630Len72)
+        Return Guid.Empty.ToString()
     End Function
     Friend Shared Function DecodeAt35842Len44() As String
         Return NameOf(DecodeAt35842Len44)
