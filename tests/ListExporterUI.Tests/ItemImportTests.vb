@@ -74,8 +74,11 @@ Public Class ItemImportTests
         Return Nothing
     End Function
 
-    <Fact>
-    Public Sub AddPutsTheDocumentPickedOnTheSourceSiteIntoTheTasksItems()
+    ''' <summary>
+    ''' The editor as the export-items page opens it; the user picks the library's document in the list, presses Add and
+    ''' closes the editor with the given button. Returns the task with the export folder and title the editor showed.
+    ''' </summary>
+    Private Function AddDocumentThenClose(ByVal closeButton As Func(Of ItemImport.ItemImportForm, Button), ByVal expected As DialogResult, ByRef exportFolder As String, ByRef documentTitle As String) As TaskSettings
         ' A task of the engine's items-list mode (013's hidden-table name, read through its own table): only that mode
         ' keys the items table by item and location. The wizard's task types are placeholders (README).
         Dim task As New TaskSettings()
@@ -83,8 +86,8 @@ Public Class ItemImportTests
         task.SourceSite.URL = _siteUrl
         Dim web As SPWeb = ConnectWeb(_siteUrl)
         Dim failure As Exception = Nothing
-        Dim exportFolder As String = Nothing
-        Dim documentTitle As String = Nothing
+        Dim folder As String = Nothing
+        Dim title As String = Nothing
 
         Using editor As New ItemImport.ItemImportForm()
             editor.TaskSettings = task
@@ -103,13 +106,14 @@ Public Class ItemImportTests
                                           Dim isDocument As Func(Of ListViewItem, Boolean) = Function(i) DirectCast(i.Tag, Pelvera.SharePoint.Remoting.UI.SPTreeNode).AbsoluteUrl = _siteUrl & "/Contracts/budget.txt"
                                           Assert.True(WaitFor(Function() Application.OpenForms.Count = 1 AndAlso editor.SourceListView.Items.Cast(Of ListViewItem)().Any(isDocument)))
                                           Dim document As ListViewItem = editor.SourceListView.Items.Cast(Of ListViewItem)().First(isDocument)
-                                          documentTitle = document.Text
+                                          title = document.Text
                                           ' The user clicks into the list (its focus tells the editor to add the list's selection).
                                           editor.SourceListView.Focus()
                                           document.Selected = True
-                                          exportFolder = editor.DestinationURLTextBox.Text
+                                          folder = editor.DestinationURLTextBox.Text
                                           editor.Add_Button.PerformClick()
-                                          editor.OK_Button.PerformClick()
+                                          Assert.Equal(1, task.ExportItems.ContentTable.Rows.Count)
+                                          closeButton(editor).PerformClick()
                                       Catch ex As Exception
                                           failure = ex
                                       Finally
@@ -134,8 +138,18 @@ Public Class ItemImportTests
             watchdog.Dispose()
             Assert.Null(failure)
             Assert.Empty(unexpected)
-            Assert.Equal(DialogResult.OK, result)
+            Assert.Equal(expected, result)
         End Using
+        exportFolder = folder
+        documentTitle = title
+        Return task
+    End Function
+
+    <Fact>
+    Public Sub AddPutsTheDocumentPickedOnTheSourceSiteIntoTheTasksItems()
+        Dim exportFolder As String = Nothing
+        Dim documentTitle As String = Nothing
+        Dim task As TaskSettings = AddDocumentThenClose(Function(editor) editor.OK_Button, DialogResult.OK, exportFolder, documentTitle)
 
         ' The task's items: index, item address, export folder, title, folder traversal, …, node type, remarks.
         Dim row As Data.DataRow = Assert.Single(task.ExportItems.ContentTable.Rows.Cast(Of Data.DataRow)())
@@ -143,6 +157,13 @@ Public Class ItemImportTests
         Assert.Equal(exportFolder, row(2))
         Assert.Equal(documentTitle, row(3))
         Assert.Equal(Data.DataRowState.Unchanged, row.RowState)
+    End Sub
+
+    ' Cancel takes back what was added in this visit: the task's items are as before.
+    <Fact>
+    Public Sub CancelDropsTheItemsAddedInTheEditor()
+        Dim task As TaskSettings = AddDocumentThenClose(Function(editor) editor.Cancel_Button, DialogResult.Cancel, Nothing, Nothing)
+        Assert.Empty(task.ExportItems.ContentTable.Rows)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
