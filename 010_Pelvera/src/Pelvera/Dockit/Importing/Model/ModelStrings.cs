@@ -1,8 +1,9 @@
 // Constants and string tables of the importer that its files use and the first commit does not hold.
-// String-table members return their own name (placeholders per BUILD.md); no text of the product is written here.
+// String-table members return their own name (placeholders per BUILD.md); no text of the product is written here, but for
+// the ten re-import table columns, which take the names 027's ReImportFilter reads them by (its designer's column names).
 namespace Pelvera.Dockit.Importing.Model
 {
-    /// <summary>String table of the importer model (table and column names, log captions); missing from the first commit. Each member returns its own name (placeholder, see BUILD.md).</summary>
+    /// <summary>String table of the importer model (table and column names, log captions); missing from the first commit. Each member returns its own name (placeholder, see BUILD.md), but the re-import columns (below).</summary>
     public static class LocalizableString
     {
         public const string AllowWriteStreamBuffering = "AllowWriteStreamBuffering";

@@ -1,7 +1,7 @@
 namespace Pelvera.DocKIT.AllList.Updating.Model
 {
     /// <summary>
-    /// Members take implicit values 0 to 3 in declaration order.
+    /// Members take implicit values in declaration order: 0 to 3 the item choices, 4 to 7 the folder-property choices of 022's folder options page.
     /// </summary>
     public enum FolderUpdateOption
     {
