@@ -1833,8 +1833,9 @@ Partial Friend NotInheritable Class StringTable
     Friend Shared Function EncodedText23() As String
         Return NameOf(EncodedText23)
     End Function
+    ''' <summary>The wizard's Finish step: the value 017's NavigatorBase.Navigate compares with.</summary>
     Friend Shared Function EncodedText24() As String
-        Return NameOf(EncodedText24)
+        Return Pelvera.Windows.Application.UI.WizardNavigationTypes.Finish
     End Function
     Friend Shared Function EncodedText25() As String
         Return NameOf(EncodedText25)
@@ -1842,11 +1843,13 @@ Partial Friend NotInheritable Class StringTable
     Friend Shared Function EncodedText26() As String
         Return NameOf(EncodedText26)
     End Function
+    ''' <summary>The wizard's Back step: the value 017's NavigatorBase.Navigate compares with.</summary>
     Friend Shared Function EncodedText27() As String
-        Return NameOf(EncodedText27)
+        Return Pelvera.Windows.Application.UI.WizardNavigationTypes.Back
     End Function
+    ''' <summary>The wizard's Next step: the value 017's NavigatorBase.Navigate compares with.</summary>
     Friend Shared Function EncodedText28() As String
-        Return NameOf(EncodedText28)
+        Return Pelvera.Windows.Application.UI.WizardNavigationTypes.[Next]
     End Function
     Friend Shared Function EncodedText29() As String
         Return NameOf(EncodedText29)
