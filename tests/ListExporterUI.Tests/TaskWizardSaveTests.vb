@@ -63,4 +63,97 @@ Public Class TaskWizardSaveTests
         Assert.Equal({"ExportOptionsPage3", "SiteConnectionPage", "ExportOptionsPage3"}, pages)
     End Sub
 
+    ''' <summary>
+    ''' Next on each page the navigator shows until the last, then Finish; True when the wizard closed with OK.
+    ''' The first page's answer is given before its Next.
+    ''' </summary>
+    Private Shared Function WalkToFinish(ByVal wizardHost As App.Core.ITaskWizard, ByVal onFirstPage As Action(Of Control), ByVal pages As List(Of String)) As Boolean
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each openForm As Form In Application.OpenForms
+                                           Dim wizard As TaskWizard.TaskWizardForm = TryCast(openForm, TaskWizard.TaskWizardForm)
+                                           If wizard Is Nothing OrElse Not wizard.Visible Then Continue For
+                                           Dim page As Control = PageShownIn(wizard)
+                                           If pages.Count > 0 AndAlso pages(pages.Count - 1) = page.GetType().Name OrElse pages.Count > 15 Then
+                                               ' A page that Next did not leave: the walk ends here.
+                                               timer.Stop()
+                                               wizard.DialogResult = DialogResult.Abort
+                                               Exit For
+                                           End If
+                                           pages.Add(page.GetType().Name)
+                                           If pages.Count = 1 Then onFirstPage(page)
+                                           Dim buttonName As String = If(TypeOf page Is App.Export.Forms.ScheduleSettingsPage, App.Strings.StringTable.EncodedText34(), App.Strings.StringTable.DecodeAt25680Len20())
+                                           Dim button As Button = DirectCast(wizard.Controls.Find(buttonName, True)(0), Button)
+                                           wizard.BeginInvoke(New MethodInvoker(Sub() button.PerformClick()))
+                                           Exit For
+                                       Next
+                                   End Sub
+            timer.Start()
+            Return wizardHost.ShowWizard() = DialogResult.OK
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Job 2: a saved task is edited in the wizard (metadata only instead of files and metadata: the file steps drop
+    ''' out), saved by Finish, then copied and deleted through the task manager's Copy and Delete.
+    ''' </summary>
+    <Fact>
+    Public Sub EditCopyThenDeleteASavedTask()
+        Dim taskName As String = "v15c-task-" & Guid.NewGuid().ToString("N")
+        Dim copyName As String = taskName & "-copy"
+        Dim taskType As String = App.Strings.StringTable.ExportTaskViewType()
+        Dim saved As TaskSettings = TaskSettings.CreateTaskSettings(String.Empty, taskType)
+        saved.SetTaskName(taskName)
+        ' A task saved with its site: the site page keeps it without connecting (SiteConnectionPage.Validate).
+        saved.SourceSite.URL = "http://127.0.0.1:1/sites/test"
+        saved.FileOptions.AttachmentFolderName = "Attachments"
+        saved.FolderOptions.SearchFolderName = "Search"
+        Assert.True(saved.Save())
+        Assert.True(saved.FileOptions.ExportPhysicalFile)
+        Dim copyPath As String = Pelvera.SPListX.TaskBase.BuildSettingsPath(copyName)
+        Try
+            ' The window hands the wizard the task's name and type (TaskWizardCommand.Create).
+            Dim pages As New List(Of String)
+            Dim edited As Boolean = WalkToFinish(App.TaskWizardCommand.Create(taskName, taskType),
+                                                 Sub(first) DirectCast(first, App.Export.Forms.ExportOptionsPage3).ExportMetadataOnlyOption.Checked = True, pages)
+            Assert.True(edited, String.Join(" > ", pages))
+            Assert.Equal(9, pages.Count)
+            Assert.False(TaskSettings.CreateInstance(taskName, String.Empty).FileOptions.ExportPhysicalFile)
+
+            Using window As New App.TaskTree.MainForm()
+                Dim handle As IntPtr = window.Handle
+                Dim tree As DataGridView = DirectCast(window.Controls.Find("TaskTreeGridView", True)(0), DataGridView)
+                ' The saved task's row, as the window adds it (see ListExportRunTests).
+                Try
+                    GetType(App.TaskTree.MainForm).GetMethod("LoadTaskBase", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window, New Object() {taskName})
+                Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is ArgumentException
+                End Try
+                tree.Rows(tree.Rows.Count - 1).Selected = True
+                window.CopyTaskButton.Enabled = True
+                ClickAndAnswerInTurn(Of Form)(window.CopyTaskButton, {
+                    Sub(box)
+                        box.Controls.OfType(Of TextBox)().Single().Text = copyName
+                        box.AcceptButton.PerformClick()
+                    End Sub})
+                Assert.True(File.Exists(copyPath))
+                Assert.False(TaskSettings.CreateInstance(copyName, String.Empty).FileOptions.ExportPhysicalFile)
+
+                ' The copy reloaded the tree: the task's row is added again.
+                Try
+                    GetType(App.TaskTree.MainForm).GetMethod("LoadTaskBase", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window, New Object() {taskName})
+                Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is ArgumentException
+                End Try
+                tree.Rows(tree.Rows.Count - 1).Selected = True
+                window.DeleteTaskButton.Enabled = True
+                window.DeleteTaskButton.PerformClick()
+            End Using
+            Assert.False(Directory.Exists(Path.GetDirectoryName(saved.GetSettingsPath())))
+            Assert.True(File.Exists(copyPath))
+        Finally
+            For Each folder As String In {Path.GetDirectoryName(saved.GetSettingsPath()), Path.GetDirectoryName(copyPath)}
+                If Directory.Exists(folder) Then Directory.Delete(folder, True)
+            Next
+        End Try
+    End Sub
+
 End Class
