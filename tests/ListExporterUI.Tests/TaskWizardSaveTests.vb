@@ -64,10 +64,11 @@ Public Class TaskWizardSaveTests
     End Sub
 
     ''' <summary>
-    ''' Next on each page the navigator shows until the last, then Finish; True when the wizard closed with OK.
-    ''' The first page's answer is given before its Next.
+    ''' Opens the wizard, answers each page the navigator shows and presses its Next, and Finish on the last page;
+    ''' True when the wizard closed with OK.
     ''' </summary>
-    Private Shared Function WalkToFinish(ByVal wizardHost As App.Core.ITaskWizard, ByVal onFirstPage As Action(Of Control), ByVal pages As List(Of String)) As Boolean
+    Private Shared Function WalkToFinish(ByVal open As Action, ByVal answer As Action(Of Control), ByVal pages As List(Of String)) As Boolean
+        Dim closedWith As DialogResult = DialogResult.None
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick, Sub()
                                        For Each openForm As Form In Application.OpenForms
@@ -80,8 +81,9 @@ Public Class TaskWizardSaveTests
                                                wizard.DialogResult = DialogResult.Abort
                                                Exit For
                                            End If
+                                           If pages.Count = 0 Then AddHandler wizard.FormClosed, Sub() closedWith = wizard.DialogResult
                                            pages.Add(page.GetType().Name)
-                                           If pages.Count = 1 Then onFirstPage(page)
+                                           answer(page)
                                            Dim buttonName As String = If(TypeOf page Is App.Export.Forms.ScheduleSettingsPage, App.Strings.StringTable.EncodedText34(), App.Strings.StringTable.DecodeAt25680Len20())
                                            Dim button As Button = DirectCast(wizard.Controls.Find(buttonName, True)(0), Button)
                                            wizard.BeginInvoke(New MethodInvoker(Sub() button.PerformClick()))
@@ -89,8 +91,9 @@ Public Class TaskWizardSaveTests
                                        Next
                                    End Sub
             timer.Start()
-            Return wizardHost.ShowWizard() = DialogResult.OK
+            open()
         End Using
+        Return closedWith = DialogResult.OK
     End Function
 
     ''' <summary>
@@ -114,8 +117,10 @@ Public Class TaskWizardSaveTests
         Try
             ' The window hands the wizard the task's name and type (TaskWizardCommand.Create).
             Dim pages As New List(Of String)
-            Dim edited As Boolean = WalkToFinish(App.TaskWizardCommand.Create(taskName, taskType),
-                                                 Sub(first) DirectCast(first, App.Export.Forms.ExportOptionsPage3).ExportMetadataOnlyOption.Checked = True, pages)
+            Dim edited As Boolean = WalkToFinish(Sub() App.TaskWizardCommand.Create(taskName, taskType).ShowWizard(),
+                                                 Sub(page)
+                                                     If pages.Count = 1 Then DirectCast(page, App.Export.Forms.ExportOptionsPage3).ExportMetadataOnlyOption.Checked = True
+                                                 End Sub, pages)
             Assert.True(edited, String.Join(" > ", pages))
             Assert.Equal(9, pages.Count)
             Assert.False(TaskSettings.CreateInstance(taskName, String.Empty).FileOptions.ExportPhysicalFile)
