@@ -39,8 +39,13 @@ Namespace TaskTree
             Unread = False
         End Sub
 
-        ''' <summary>Key of a task row: its name, its category (type) and owner.</summary>
+        ''' <summary>
+        ''' Key of a task row: its name, its type and owner. The type has a field of its own (the constructor's second
+        ''' value is the row's run status or file, TaskTree/MainForm.2.vb): empty until LoadSelectedTask reads it from the
+        ''' task's settings.
+        ''' </summary>
         Private Partial Structure TaskKey
+            Private _taskType As String
             Public ReadOnly Property TaskName As String
                 Get
                     Return ApplicationName
@@ -48,10 +53,10 @@ Namespace TaskTree
             End Property
             Public Property TaskType As String
                 Get
-                    Return IsApplicationLibrary
+                    Return _taskType
                 End Get
                 Set(ByVal value As String)
-                    IsApplicationLibrary = value
+                    _taskType = value
                 End Set
             End Property
             Public Property TaskOwner As String
