@@ -68,22 +68,28 @@ Namespace AppEnvironmentHost
         End Function
     End Class
 
-    ''' <summary>Raises the events of a run that TaskProgressForm handles.</summary>
+    ''' <summary>
+    ''' Raises the events of a run that TaskProgressForm handles. The run goes on the form's worker thread and the form's
+    ''' progress handler sets its controls directly, so each event is raised on the thread that created the source (the
+    ''' form's: StartTask creates the runner), and waits for its handlers, as a window message sent across threads does.
+    ''' </summary>
     Public Class TaskEventSource
         Public Event TaskExecutionEnded As TaskStateEventHandler
         Public Event TaskProgressInfo As TaskProgressInfoEventHandler
         Public Event ProcessExecutionEnded As TaskStateEventHandler
 
+        Private ReadOnly _context As Threading.SynchronizationContext = If(Threading.SynchronizationContext.Current, New Threading.SynchronizationContext())
+
         Public Sub OnTaskExecutionEnded(ByVal status As Boolean)
-            RaiseEvent TaskExecutionEnded(Me, status)
+            _context.Send(Sub(state) RaiseEvent TaskExecutionEnded(Me, status), Nothing)
         End Sub
 
         Public Sub OnTaskProgressInfo(ByVal e As TaskProgressEventArgs)
-            RaiseEvent TaskProgressInfo(Me, e)
+            _context.Send(Sub(state) RaiseEvent TaskProgressInfo(Me, e), Nothing)
         End Sub
 
         Public Sub OnProcessExecutionEnded(ByVal canEnd As Boolean)
-            RaiseEvent ProcessExecutionEnded(Me, canEnd)
+            _context.Send(Sub(state) RaiseEvent ProcessExecutionEnded(Me, canEnd), Nothing)
         End Sub
     End Class
 

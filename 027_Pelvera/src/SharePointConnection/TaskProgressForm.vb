@@ -392,7 +392,7 @@ Namespace SharePointConnection
             m_checkSumresult = RunTaskResult.Completed
 
             Try
-                If Me.CreateExportActivity Then
+                If CBool(Me.Invoke(New Func(Of Boolean)(AddressOf Me.CreateExportActivity))) Then
                     Me.m_checkSumresult = Me.taskRunner.ValidateTaskSettings(CType(Me.objTaskData, AppEnvironmentHost.ConfigurationSource))
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.HTMLEXPORTER, UiText.RunHtmlStatusText, m_checkSumresult.ToString())
                 End If
@@ -415,7 +415,7 @@ Namespace SharePointConnection
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.HTMLEXPORTER, UiText.RunHtmlStatusText, m_errorMessage)
                 SetFinalResult(m_errorMessage, True)
                 Me.taskRunner.CloseTaskActivityPersistance()
-                Me.m_MoverInvoke.Invoke()
+                Me.Invoke(Me.m_MoverInvoke)
             End Try
         End Sub
 

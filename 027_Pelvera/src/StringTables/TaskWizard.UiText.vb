@@ -1,4 +1,5 @@
-' String table of part 027: the file leaves it out. Per BUILD.md each member returns its own name (placeholder).
+' String table of part 027: the file leaves it out. Per BUILD.md each member returns its own name (placeholder); gpc,
+' which ImportForm's designer makes a Guid of, the empty Guid.
 
 Namespace TaskWizard
     Public NotInheritable Class UiText
@@ -4907,8 +4908,9 @@ Namespace TaskWizard
         Public Shared Function [gpb](ParamArray args As Object()) As String
             Return NameOf([gpb])
         End Function
+        ''' <summary>The destination tree's view id (ImportForm's designer makes a Guid of it): the empty Guid.</summary>
         Public Shared Function [gpc](ParamArray args As Object()) As String
-            Return NameOf([gpc])
+            Return Guid.Empty.ToString()
         End Function
         Public Shared Function [gpe](ParamArray args As Object()) As String
             Return NameOf([gpe])

@@ -22,14 +22,14 @@ Friend Class MainTaskPage
 
     Public Overrides Sub Initialize()
         _filterPage = New AdvancedFilterPage()
-        ' [waits on SharePointConnection.ImportForm's resources] _moveFilesPage = New MoveFilesPage()
+        _moveFilesPage = New MoveFilesPage()
         _settingsPage = New SettingsPage(_taskSettings)
         _taskPage = New TaskPage(False, False)
         _resultPage = New ResultPage(_taskSettings)
 
         AddPage(New IntroPage())
         AddPage(New WebProfilePage())
-        ' [waits on SharePointConnection.ImportForm's resources] AddPage(_moveFilesPage)
+        AddPage(_moveFilesPage)
         AddPage(_taskPage)
         AddPage(New ColumnMappingPage(_taskSettings, False))
         AddPage(_resultPage)
@@ -51,7 +51,7 @@ Friend Class MainTaskPage
         ElseIf TypeOf page Is ColumnMappingPage Then
             Me._resultPage.Dirty(True)
         ElseIf TypeOf page Is WebProfilePage Then
-            ' [waits on SharePointConnection.ImportForm's resources] Me._moveFilesPage.Dirty(True)
+            Me._moveFilesPage.Dirty(True)
             Me._settingsPage.Dirty(True)
         End If
     End Sub
