@@ -75,10 +75,9 @@ Namespace Dialogs
         ''' the system's; the type name of the file's extension ("TXT File"), or "File".</summary>
         Private Shared Function ane(ByVal path As String, ByVal attributes As Integer, ByRef info As FileIconInfo, ByVal size As Integer, ByVal flags As Integer) As Integer
             If (flags And &H100) <> 0 Then
-                info.SpTUEZ = If(System.IO.File.Exists(path), Icon.ExtractAssociatedIcon(path), SystemIcons.WinLogo).Handle
+                info.SpTUEZ = ShellFileTypes.TypeIcon(path).Handle
             End If
-            Dim extension As String = System.IO.Path.GetExtension(path).TrimStart("."c).ToUpperInvariant()
-            info.aoz = If(extension.Length = 0, "File", extension & " File")
+            info.aoz = ShellFileTypes.TypeName(path)
             Return 1
         End Function
 

@@ -454,8 +454,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
 
         ''' <summary>The icon of a file or folder: the icon of the file's type, else the system's.</summary>
         Private Function GetIcon(ByVal path As String) As Icon
-            If IO.File.Exists(path) Then Return Icon.ExtractAssociatedIcon(path)
-            Return SystemIcons.WinLogo
+            Return ShellFileTypes.TypeIcon(path)
         End Function
 
         ''' <summary>Adds an icon to the source images under a key (once).</summary>

@@ -238,10 +238,9 @@ Namespace SharePointConnection
         ''' </summary>
         Private Shared Function SHGetFileInfo(ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As UInteger) As Integer
             If (uFlags And &H100UI) <> 0 Then
-                psfi.hIcon = If(System.IO.File.Exists(pszPath), Icon.ExtractAssociatedIcon(pszPath), SystemIcons.WinLogo).Handle
+                psfi.hIcon = ShellFileTypes.TypeIcon(pszPath).Handle
             End If
-            Dim extension As String = System.IO.Path.GetExtension(pszPath).TrimStart("."c).ToUpperInvariant()
-            psfi.szTypeName = If(extension.Length = 0, "File", extension & " File")
+            psfi.szTypeName = ShellFileTypes.TypeName(pszPath)
             Return 1
         End Function
 
