@@ -6,7 +6,7 @@ Namespace Logging
     ''' The application's error log writer (ErrorLog.ActiveErrorLogWriter, as 017's AppLogger gives it) under the
     ''' name that the list updater's other-version wizards write to.
     ''' </summary>
-    Public NotInheritable Class LogHost
+    Partial Public NotInheritable Class LogHost
 
         Private Sub New()
         End Sub

@@ -96,6 +96,9 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         Global = LoggedinUser,
         Profile = ContextName,
         // 022's account page of a third version (App/MetadataPages/CredentialsWizardPage): a stored named account.
-        Recurring = ContextName
+        Recurring = ContextName,
+        // 022's export-task destination page (ScheduleTaskUi/DestinationSitePage): the current user and a named account.
+        CurrentUser = LoggedinUser,
+        Specific = Self
     }
 }

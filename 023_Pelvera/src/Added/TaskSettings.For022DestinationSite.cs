@@ -1,0 +1,20 @@
+// The names under which 022's export-task destination page (ScheduleTaskUi/DestinationSitePage) reads the task
+// (declared in no file): its action type, its name (empty while the task is new) and its update items file, whose
+// content table holds the page's metadata and delete rule rows.
+namespace Pelvera.DocKIT.AllList
+{
+    public abstract partial class TaskBase
+    {
+        public BaseActionType VMq8UZ() => GetActionType();
+
+        public string PF7lmZ() => TaskName;
+    }
+}
+
+namespace Pelvera.DocKIT.AllList.Updating.Model
+{
+    public partial class TaskSettings
+    {
+        public Pelvera.Dockit.AllList.Updating.Model.UpdateItemsDataFile __n83d33623089bb70891c175df() => UpdateItems;
+    }
+}
