@@ -83,8 +83,8 @@ Partial Public Class PermissionsForm
                             settingsMapping = MappingSettings.GetInstance(nodeName)
                             DirectCast(settingsMapping, MappingBase).SetColumnValues(nodeName)
                         End If
-                        mappingColumns = settingsMapping.ColumnMapping.columns
-                        mappingColumns.Clear()
+                        Dim columnList As List(Of MappingColumns) = settingsMapping.ColumnMapping.columns
+                        columnList.Clear()
                         Dim name As String, spName As String, spType As String
                         ' Only items in the third group of the list view become saved column
                         ' mappings.
@@ -92,7 +92,7 @@ Partial Public Class PermissionsForm
                             name = it.Text
                             spName = it.SubItems(1).Text
                             spType = it.SubItems(2).Text
-                            mappingColumns.Add(New MappingColumns(name, spName, spType, columnValue))
+                            columnList.Add(New MappingColumns(name, spName, spType, columnValue))
                         Next
                         ' These calls run after the column list is rebuilt and before
                         ' SaveSettings, so anything they store on settingsMapping is included in

@@ -7,7 +7,6 @@ Imports Contracts
 Imports CollectRequests
 
 Namespace ActivityLogReports
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class PermissionsForm
     Inherits System.Windows.Forms.Form
     Implements IDesignerSupport, IEntryView, IDestinationView
@@ -348,7 +347,7 @@ Partial Public Class PermissionsForm
                 ' The second argument to Connect is an empty string. The version family from that
                 ' connection, the form and the list view go into the request, so replies can
                 ' target lv.
-                Dim _request As New MemberCollectRequest(serverlist, reqmanger.Connect(serverlist, "").Version.Family, SoapRequestManager.DefinitionType.None, Me, lv)
+                Dim _request As New MemberCollectRequest(serverlist, reqmanger.Connect(serverlist, "").Version.Family, SoapRequestManager.DefinitionType.Web, Me, lv)
                 reqmanger.SendRequest(RequestType.LiveQueryAll, _request, True)
             Catch ex As Exception
                 ' Errors are shown to the user as well as logged.

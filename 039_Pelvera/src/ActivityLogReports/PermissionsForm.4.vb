@@ -4,7 +4,6 @@ Imports ExportTemplateWizard
 Imports Logging
 
 Namespace ActivityLogReports
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class PermissionsForm
     Inherits System.Windows.Forms.Form
     Implements Contracts.IDesignerSupport, Contracts.IEntryView, Contracts.IDestinationView

@@ -6,7 +6,6 @@ Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 
 Namespace ActivityLogReports
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class PermissionsForm
     Inherits Form
     Implements IDesignerSupport
@@ -228,7 +227,7 @@ Partial Public Class PermissionsForm
 
     Private Sub OnGridKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.Delete Then
-            RemoveSelectedRow()
+            RemoveSelectedRow(sender, e)
         ElseIf e.KeyCode = Keys.Enter Then
             AcceptEntry()
         End If

@@ -2,7 +2,6 @@ Option Strict Off
 Imports Pelvera.XPlica
 Imports ExportTemplateWizard
 Namespace ActivityLogReports
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class PermissionsForm
     Inherits Form
     Implements Contracts.IDesignerSupport, Contracts.IEntryView, Contracts.IDestinationView

@@ -495,7 +495,7 @@ Friend Class TemplateSettingsPage
     End Sub
 
     Private Sub ManageTemplatesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManageTemplatesButton.Click
-        Dim templatesForm As ActivityLogExport.MappingSettingsForm
+        Dim templatesForm As ActivityLogReports.PermissionsForm
         Dim columnMappingTemplateName As String
         Dim domainTemplateName As String
         Dim listCreationOptionTemplateName As String
@@ -509,7 +509,7 @@ Friend Class TemplateSettingsPage
         listCreationOptionTemplateName = Me.ListCreationOptionComboBox.Text
         permissionMappingTemplateName = Me.PermissionMappingComboBox.Text
 
-        templatesForm = New ActivityLogExport.MappingSettingsForm(True)
+        templatesForm = New ActivityLogReports.PermissionsForm(True)
         templatesForm.ShowDialog(Me)
 
         ' Reloads after the dialog because templates may have been added, renamed or deleted

@@ -6,7 +6,7 @@ namespace Pelvera.XPlica
 {
     [Serializable]
     [XmlType("MappingBase")]
-    public class MappingBase
+    public partial class MappingBase
     {
         [XmlIgnore]
         private string _templateName;

@@ -39,7 +39,10 @@ namespace Pelvera.XPlica
         UseNewName = SetManually,
         Changeto = SetManually,
         Prefixwith = 7,
-        ReplaceFilename = 8
+        ReplaceFilename = 8,
+        // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
+        // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
+        AsStaticText = SetManually, SetAsFixedValue = SetManually, AsXtract = TakeFromColumn, ImportValuesFromContentAsPerXMLMapping = TakeFromColumn, AsFile = TakeNameFromFile, SQLMapping = TakeNameFromList
     }
 
     /// <summary>
@@ -107,7 +110,10 @@ namespace Pelvera.XPlica
         CreateNew = FromSharePoint,
         // The name that 039's export template wizard (ExportTemplateWizard TemplateSettingsPage) uses for its default
         // column template: the list's default content type.
-        UseSharePointDefault = SharePointColumn
+        UseSharePointDefault = SharePointColumn,
+        // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
+        // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
+        DoNotUpdate = FromSource, FixedValue = FromSharePoint, AsStaticText = FromSharePoint, ImportValuesFromContentAsPerXMLMapping = ExternalColumn, AsReadOnly = ExternalColumn, SQLMapping = MapToExisting, UseXTRACTDefault = MapToExisting
     }
 
     /// <summary>
@@ -134,7 +140,10 @@ namespace Pelvera.XPlica
         // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
         Changeto = FromSharePoint,
         Prefixwith = 4,
-        Suffixwith = 5
+        Suffixwith = 5,
+        // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
+        // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
+        AsStaticText = FromSharePoint, AsXtract = FromSource, AsSpecific = SharePointColumn
     }
 
     /// <summary>
@@ -195,7 +204,10 @@ namespace Pelvera.XPlica
         DoNotModify = NotApplicable,
         // The name that 039's export template wizard (ExportTemplateWizard TemplateSettingsPage) uses for its default
         // column template: the date of the item's own properties.
-        PickFromFileFolderProperties = SharePointColumn
+        PickFromFileFolderProperties = SharePointColumn,
+        // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
+        // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
+        DoNotUpdate = NotApplicable, SetAsFixedValue = Specified, AsStaticText = Specified, ImportValuesFromContentAsPerXMLMapping = ExternalColumn, AsOrigin = ExternalColumn, SQLMapping = TakeFromList, AsSpecific = TakeFromList
     }
 
     /// <summary>
@@ -253,7 +265,10 @@ namespace Pelvera.XPlica
         DoNotModify = NotApplicable,
         // The name that 039's export template wizard (ExportTemplateWizard TemplateSettingsPage) uses for its default
         // column template: the SharePoint user column.
-        UseSharePointUser = SharePointColumn
+        UseSharePointUser = SharePointColumn,
+        // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
+        // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
+        DoNotUpdate = NotApplicable, SetAsFixedValue = Specified, AsStaticText = Specified, ImportValuesFromContentAsPerXMLMapping = ExternalColumn, AsOrigin = ExternalColumn, SQLMapping = TakeFromList, AsSpecificUser = TakeFromList
     }
 
     /// <summary>
@@ -287,7 +302,10 @@ namespace Pelvera.XPlica
         // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
         NotApply = DoNotImport,
         Prefixwith = 5,
-        Suffixwith = 6
+        Suffixwith = 6,
+        // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
+        // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
+        DoNotUpdate = DoNotImport, AsOrigin = FromSource, AsSpecific = FromSharePoint
     }
 
     /// <summary>
@@ -328,7 +346,10 @@ namespace Pelvera.XPlica
         FixedValue = SpecificComment,
         // The name that 039's export template wizard (ExportTemplateWizard TemplateSettingsPage) uses for its default
         // column template: added to the existing comment.
-        AddToExistingCheckIn = Append
+        AddToExistingCheckIn = Append,
+        // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
+        // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
+        DoNotUpdate = DoNotImport, AsStaticText = SpecificComment, AsXtract = FromSource, ImportValuesFromContentAsPerXMLMapping = FromSource, AsSpecific = Destinationonly, SQLMapping = Destinationonly
     }
 
     // Type of the Alternate value - File/Folder Created/Modified by/date
@@ -377,6 +398,9 @@ namespace Pelvera.XPlica
         // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
         SystemAccount = 8,
         UserInformationList = 9,
-        LookupListValue = 10
+        LookupListValue = 10,
+        // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
+        // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
+        LoginName = 11, DisplayName = 12
     }
 }
