@@ -38,6 +38,10 @@ Namespace ActivityLogReports
         Friend WithEvents checkedListView, checkedSourceList, excludedListView, groupListView, includedListView, lv_FileDetails, membersListView, permissionLevelsListView, cmboBoxDstnPermissionLvl, cmboBoxSrcPermissionLvl As ListView
         Friend WithEvents domainMappingGrid, mappingGrid, permMappingsGrid, importColumnsGrid, columnOptionsGrid, templateGrid, dgCustomFields, dgCreateAttributes, dgApprovalContentTypeOptions, DtGridDestColumns As DataGridView
         Friend WithEvents metadataImageList As ImageList
+        ' The pages' other commands (the handlers in the other halves that no code joins).
+        Friend WithEvents loadDomainsButton, pickDomainButton, pickIncludedButton, pickExcludedButton, saveUserPairButton, clearUserPairsButton As Button
+        Friend WithEvents importSourceColumnsButton, importMetadataColumnsButton, clearCustomFieldsButton, addColumnOptionButton, editApprovalButton, refreshViewButton, resetViewButton As Button
+        Friend WithEvents loadIncludedLink, loadExcludedLink, helpLink As LinkLabel
 
         Private Sub InitializeComponent()
             Me.SuspendLayout()
@@ -69,16 +73,20 @@ Namespace ActivityLogReports
             summaryBox = NewBox("summaryBox") : checkedNameBox = NewBox("checkedNameBox")
             checkedListView = NewList("checkedListView", True) : checkedSourceList = NewList("checkedSourceList", False)
             emptyCheckedLabel = NewLabel("emptyCheckedLabel") : emptyListLabel = NewLabel("emptyListLabel")
-            btnSaveEntry = NewButton("btnSaveEntry")
+            btnSaveEntry = NewButton("btnSaveEntry") : loadDomainsButton = NewButton("loadDomainsButton") : pickDomainButton = NewButton("pickDomainButton")
             domainMappingGrid = NewGrid("domainMappingGrid")
-            Place(tbDomainMpng, summaryBox, checkedNameBox, btnSaveEntry, checkedListView, emptyCheckedLabel, checkedSourceList, emptyListLabel, domainMappingGrid)
+            Place(tbDomainMpng, summaryBox, checkedNameBox, btnSaveEntry, loadDomainsButton, checkedListView, emptyCheckedLabel, pickDomainButton, checkedSourceList, emptyListLabel, domainMappingGrid)
 
             ' Users: the included and excluded names and the list of mapped pairs.
             includedNameBox = NewBox("includedNameBox") : excludedNameBox = NewBox("excludedNameBox")
             includedListView = NewList("includedListView", False) : excludedListView = NewList("excludedListView", False)
             includedEmptyLabel = NewLabel("includedEmptyLabel") : excludedEmptyLabel = NewLabel("excludedEmptyLabel")
             mappingGrid = NewGrid("mappingGrid")
-            Place(tbUserMpng, includedNameBox, excludedNameBox, includedListView, includedEmptyLabel, excludedListView, excludedEmptyLabel, mappingGrid)
+            loadIncludedLink = NewLink("loadIncludedLink") : loadExcludedLink = NewLink("loadExcludedLink")
+            pickIncludedButton = NewButton("pickIncludedButton") : pickExcludedButton = NewButton("pickExcludedButton")
+            saveUserPairButton = NewButton("saveUserPairButton") : clearUserPairsButton = NewButton("clearUserPairsButton")
+            Place(tbUserMpng, includedNameBox, pickIncludedButton, excludedNameBox, pickExcludedButton, saveUserPairButton, loadIncludedLink, includedListView, includedEmptyLabel,
+                  loadExcludedLink, excludedListView, excludedEmptyLabel, mappingGrid, clearUserPairsButton)
 
             ' The column mappings: the metadata values list and its source columns.
             lv_FileDetails = NewList("lv_FileDetails", False)
@@ -90,7 +98,7 @@ Namespace ActivityLogReports
             groupListView = NewList("groupListView", False)
             CboBoxSrcColumns = NewCombo("CboBoxSrcColumns") : CboBoxDestColumns = NewCombo("CboBoxDestColumns")
             BrowsedFileText = NewBox("BrowsedFileText") : CboSheetname = NewCombo("CboSheetname") : btnGetSheetName = NewButton("btnGetSheetName")
-            Place(tbColumnMpng, lv_FileDetails, groupListView, CboBoxSrcColumns, CboBoxDestColumns, BrowsedFileText, CboSheetname, btnGetSheetName)
+            Place(tbColumnMpng, lv_FileDetails, CboBoxSrcColumns, CboBoxDestColumns, BrowsedFileText, CboSheetname, btnGetSheetName)
 
             ' The template directory: its column rows.
             importColumnsGrid = NewGrid("importColumnsGrid") : DtGridDestColumns = NewGrid("DtGridDestColumns")
@@ -103,7 +111,10 @@ Namespace ActivityLogReports
             txtCustomAttributeSource = NewBox("txtCustomAttributeSource") : txtCustomAttributeDestination = NewBox("txtCustomAttributeDestination")
             btnAddCustomField = NewButton("btnAddCustomField") : btnEditCustomField = NewButton("btnEditCustomField") : btnRemoveCustomField = NewButton("btnRemoveCustomField")
             dgCustomFields = NewGrid("dgCustomFields")
-            Place(tbColumnsOnTgtOnline, txtSharepointColumns, txtMetadataColumns, txtCustomAttributeSource, txtCustomAttributeDestination, btnAddCustomField, btnEditCustomField, btnRemoveCustomField, dgCustomFields)
+            importSourceColumnsButton = NewButton("importSourceColumnsButton") : importMetadataColumnsButton = NewButton("importMetadataColumnsButton")
+            clearCustomFieldsButton = NewButton("clearCustomFieldsButton")
+            Place(tbColumnsOnTgtOnline, txtSharepointColumns, importSourceColumnsButton, txtMetadataColumns, importMetadataColumnsButton, txtCustomAttributeSource, txtCustomAttributeDestination,
+                  btnAddCustomField, btnEditCustomField, btnRemoveCustomField, clearCustomFieldsButton, dgCustomFields)
 
             ' The column options: the created columns and the approval options.
             columnOptionsGrid = NewGrid("columnOptionsGrid") : dgCreateAttributes = NewGrid("dgCreateAttributes")
@@ -111,11 +122,11 @@ Namespace ActivityLogReports
             RemoveColumnOptionFromList_button = NewButton("RemoveColumnOptionFromList_button") : cmdClearColOpMappings = NewButton("cmdClearColOpMappings")
             cmbApprovalDecision = NewCombo("cmbApprovalDecision") : cmbApprovalComment = NewCombo("cmbApprovalComment")
             cmbApprovalContentTypeOptionAttributes = NewCombo("cmbApprovalContentTypeOptionAttributes")
-            btnAddApprovalDecision = NewButton("btnAddApprovalDecision")
+            btnAddApprovalDecision = NewButton("btnAddApprovalDecision") : editApprovalButton = NewButton("editApprovalButton") : addColumnOptionButton = NewButton("addColumnOptionButton")
             btnRemoveApprovalContentTypeOptions = NewButton("btnRemoveApprovalContentTypeOptions") : btnRemoveAllApprovalContentTypeOptions = NewButton("btnRemoveAllApprovalContentTypeOptions")
             dgApprovalContentTypeOptions = NewGrid("dgApprovalContentTypeOptions")
-            Place(tbColumnOptnsMpng, columnOptionsGrid, RemoveColumnOptionFromList_button, cmdClearColOpMappings, dgCreateAttributes, btnRemoveColumn, btnRemoveAllColumns,
-                  cmbApprovalDecision, cmbApprovalComment, cmbApprovalContentTypeOptionAttributes, btnAddApprovalDecision, btnRemoveApprovalContentTypeOptions, btnRemoveAllApprovalContentTypeOptions, dgApprovalContentTypeOptions)
+            Place(tbColumnOptnsMpng, columnOptionsGrid, RemoveColumnOptionFromList_button, cmdClearColOpMappings, addColumnOptionButton, dgCreateAttributes, btnRemoveColumn, btnRemoveAllColumns,
+                  cmbApprovalDecision, cmbApprovalComment, cmbApprovalContentTypeOptionAttributes, btnAddApprovalDecision, editApprovalButton, btnRemoveApprovalContentTypeOptions, btnRemoveAllApprovalContentTypeOptions, dgApprovalContentTypeOptions)
 
             ' The list templates: source and SharePoint template pairs.
             CboListTemplateSource = NewCombo("CboListTemplateSource") : CboListTemplateDest = NewCombo("CboListTemplateDest")
@@ -126,8 +137,8 @@ Namespace ActivityLogReports
             ' The general page: the add buttons of the selected group and the search box.
             btnAddUserMapping = NewButton("btnAddUserMapping") : btnAddAtrributeMapping = NewButton("btnAddAtrributeMapping") : btnAddPermissionMapping = NewButton("btnAddPermissionMapping")
             btnDuplicate = NewButton("btnDuplicate") : btnDelete = NewButton("btnDelete") : RefreshButtonClick = NewButton("RefreshButtonClick")
-            searchTextBox = NewBox("searchTextBox")
-            Place(tbMappingsMpng, btnAddUserMapping, btnAddAtrributeMapping, btnAddPermissionMapping, btnDuplicate, btnDelete, RefreshButtonClick, searchTextBox)
+            searchTextBox = NewBox("searchTextBox") : helpLink = NewLink("helpLink")
+            Place(tbMappingsMpng, btnAddUserMapping, btnAddAtrributeMapping, btnAddPermissionMapping, btnDuplicate, btnDelete, RefreshButtonClick, searchTextBox, groupListView, helpLink)
 
             ' Permissions: members and permission levels, the pairs grid.
             membersTextBox = NewBox("membersTextBox") : permissionTextBox = NewBox("permissionTextBox")
@@ -137,9 +148,10 @@ Namespace ActivityLogReports
             cmboBoxSrcPermissionLvl = NewList("cmboBoxSrcPermissionLvl", True) : cmboBoxDstnPermissionLvl = NewList("cmboBoxDstnPermissionLvl", True)
             btnAddEntry = NewButton("btnAddEntry") : removeRowButton = NewButton("removeRowButton") : clearRowsButton = NewButton("clearRowsButton")
             cmdRemovePermission = NewButton("cmdRemovePermission") : btnGlobalPermAssignment = NewButton("btnGlobalPermAssignment")
+            refreshViewButton = NewButton("refreshViewButton") : resetViewButton = NewButton("resetViewButton")
             permMappingsGrid = NewGrid("permMappingsGrid")
             Place(tbPermMpng, membersTextBox, permissionTextBox, btnAddEntry, membersListView, permissionLevelsListView, txtBxSourcePermLvl, txtBxDestinationPermLvl, TxtDestinationLevel,
-                  CmboboxDestinationPermission, cmboBoxSrcPermissionLvl, cmboBoxDstnPermissionLvl, removeRowButton, clearRowsButton, cmdRemovePermission, btnGlobalPermAssignment, permMappingsGrid)
+                  CmboboxDestinationPermission, cmboBoxSrcPermissionLvl, cmboBoxDstnPermissionLvl, removeRowButton, clearRowsButton, cmdRemovePermission, btnGlobalPermAssignment, refreshViewButton, resetViewButton, permMappingsGrid)
 
             tbcntlWhltMppng.TabPages.Add(tbMappingsMpng)
             Me.Controls.Add(tbcntlWhltMppng)
@@ -173,6 +185,33 @@ Namespace ActivityLogReports
             AddHandler btnRemoveAllApprovalContentTypeOptions.Click, AddressOf OnClearMappingsClick
             AddHandler btnRemoveColumn.Click, AddressOf OnDeleteColumnOptionClick
             AddHandler btnRemoveAllColumns.Click, AddressOf OnClearColumnOptionsClick
+            AddHandler loadDomainsButton.Click, AddressOf Button4_Click
+            AddHandler pickDomainButton.Click, AddressOf Button5_Click
+            AddHandler checkedListView.ItemChecked, AddressOf checkedListView_ItemChecked
+            AddHandler pickIncludedButton.Click, AddressOf Button8_Click
+            AddHandler pickExcludedButton.Click, AddressOf Button9_Click
+            AddHandler saveUserPairButton.Click, AddressOf Button10_Click
+            AddHandler clearUserPairsButton.Click, AddressOf ClearMappings
+            AddHandler loadIncludedLink.LinkClicked, AddressOf linkSharePoint_LinkClicked
+            AddHandler loadExcludedLink.LinkClicked, AddressOf linkColumnmatchmapping_LinkClicked
+            AddHandler mappingGrid.CellEndEdit, AddressOf DataGridView2_CellEndEdit
+            AddHandler groupListView.MouseClick, AddressOf lvListView_MouseClick
+            AddHandler groupListView.KeyDown, AddressOf lvListView_KeyPress
+            AddHandler helpLink.LinkClicked, AddressOf OnHelpLinkClicked
+            AddHandler txtSharepointColumns.TextChanged, AddressOf ApplyColumnSettings
+            AddHandler txtMetadataColumns.TextChanged, AddressOf ApplyColumnSettings
+            AddHandler importSourceColumnsButton.Click, AddressOf OnImportSourceColumnsClick
+            AddHandler importMetadataColumnsButton.Click, AddressOf OnImportMetadataColumnsClick
+            AddHandler dgCustomFields.SelectionChanged, AddressOf OnEntrySelectionChanged
+            AddHandler clearCustomFieldsButton.Click, AddressOf OnClearEntriesClick
+            AddHandler addColumnOptionButton.Click, AddressOf OnAddColumnOptionClick
+            AddHandler editApprovalButton.Click, AddressOf OnEditMappingClick
+            AddHandler lv_FileDetails.SelectedIndexChanged, AddressOf OnSourceSelectionChanged
+            AddHandler refreshViewButton.Click, AddressOf RefreshViewClick
+            AddHandler resetViewButton.Click, AddressOf ResetViewClick
+            AddHandler membersListView.ItemSelectionChanged, AddressOf OnFirstListItemSelectionChanged
+            AddHandler permissionLevelsListView.ItemSelectionChanged, AddressOf OnSecondListItemSelectionChanged
+            AddHandler cmboBoxSrcPermissionLvl.ItemSelectionChanged, AddressOf OnThirdListItemSelectionChanged
             Me.ResumeLayout(False)
         End Sub
 
@@ -196,6 +235,10 @@ Namespace ActivityLogReports
 
         Private Shared Function NewButton(ByVal name As String) As Button
             Return New Button() With {.Name = name, .Text = name, .AutoSize = True}
+        End Function
+
+        Private Shared Function NewLink(ByVal name As String) As LinkLabel
+            Return New LinkLabel() With {.Name = name, .Text = name, .AutoSize = True}
         End Function
 
         Private Shared Function NewCombo(ByVal name As String) As ComboBox

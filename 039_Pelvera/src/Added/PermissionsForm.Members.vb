@@ -263,13 +263,13 @@ Namespace ActivityLogReports
             ClearListViewSelection(sourceList)
         End Sub
 
-        ''' <summary>The third list's checked names into the search box (as the first two lists fill theirs).</summary>
+        ''' <summary>The third list (the source permission levels) into its text box, as the first two lists fill theirs.</summary>
         Private Sub RefreshCheckedListThree()
             Dim builder As New StringBuilder
-            For Each item As ListViewItem In checkedListView.CheckedItems
+            For Each item As ListViewItem In cmboBoxSrcPermissionLvl.CheckedItems
                 builder.AppendFormat(ReportStrings.ListItemFormat, item.Text, ReportStrings.Separator)
             Next
-            searchTextBox.Text = builder.ToString.Trim.TrimEnd(","c)
+            txtBxSourcePermLvl.Text = builder.ToString.Trim.TrimEnd(","c)
         End Sub
 
         ' The image of a new user or permission template node beside the group's image (3).
