@@ -34,7 +34,9 @@ namespace SharePointServer
                     var ids = new HashSet<int>(Security.PrincipalsOf(web));
                     foreach (var g in site.Groups.OfType<JObject>().Where(g => ids.Contains((int)g["Id"])).ToList())
                         foreach (var m in (JArray)g["Users"] ?? new JArray()) ids.Add((int)m);
-                    body = Users(site.Users.OfType<JObject>().Where(u => ids.Contains((int)u["Id"])));
+                    // The caller (SPWeb's role-assignment loader) reads the web's groups from the same reply.
+                    body = Users(site.Users.OfType<JObject>().Where(u => ids.Contains((int)u["Id"])))
+                        + Groups(site, site.Groups.OfType<JObject>().Where(g => ids.Contains((int)g["Id"])));
                     break;
                 }
                 case "GetGroupCollectionFromSite":
