@@ -1,7 +1,7 @@
 ' The string table MessageText of the list updater's other-version wizards (TaskWizard, ScheduleTaskUi,
 ' App/MetadataPages, ExportTaskViews), which no file declares: each member returns its own name as a
 ' placeholder. Members are added as their callers come into the build.
-Friend NotInheritable Class MessageText
+Partial Friend NotInheritable Class MessageText
     Public Const [CopyDataDescription] As String = NameOf([CopyDataDescription])
     Public Const [CopyDataStep1] As String = NameOf([CopyDataStep1])
     Public Const [CopyDataStep2] As String = NameOf([CopyDataStep2])

@@ -60,13 +60,13 @@ Friend Class TaskOptionsPage
         If Me.mSettings.Metadata.StandardActionOption Then
             Me.ErrorHintPanel.Visible = False
             Select Case Me.mSettings.Metadata.ItemAction
-                Case ItemActionOptions.DefaultAction
+                Case ItemActionOptions.None
                     Me.RadioDefaultAction.Checked = True
-                Case ItemActionOptions.Keep, ItemActionOptions.KeepVersion
+                Case ItemActionOptions.UpdateActionColumn, ItemActionOptions.AddVersion
                     Me.RadioKeepVersion.Checked = True
                 Case ItemActionOptions.Overwrite
                     Me.RadioOverwriteAction.Checked = True
-                Case ItemActionOptions.SuppressVersion
+                Case ItemActionOptions.Replace
                     Me.RadioSuppressVersion.Checked = True
                 Case Else
                     Me.RadioDefaultAction.Checked = True
@@ -107,11 +107,11 @@ Friend Class TaskOptionsPage
 
 
         Select Case Me.mSettings.FileOptions.UserCheckedOutAction
-            Case FileOptions.CheckedOutUserOptions.Keep
+            Case FileOptions.CheckedOutUserOptions.LeaveAsIs
                 Me.RadioCheckedOutKeep.Checked = True
             Case FileOptions.CheckedOutUserOptions.CheckIn
                 Me.RadioCheckedOutCheckIn.Checked = True
-            Case FileOptions.CheckedOutUserOptions.Discard
+            Case FileOptions.CheckedOutUserOptions.Overwrite
                 Me.RadioCheckedOutDiscard.Checked = True
         End Select
 
@@ -144,10 +144,10 @@ Friend Class TaskOptionsPage
         ' match their choice.
         If Me.mSettings.Metadata.StandardActionOption Then
             If Me.RadioDefaultAction.Checked Then
-                Me.mSettings.Metadata.ItemAction = ItemActionOptions.DefaultAction
+                Me.mSettings.Metadata.ItemAction = ItemActionOptions.None
                 Me.mSettings.Metadata.ActionColumn = ""
             ElseIf Me.RadioKeepVersion.Checked Then
-                Me.mSettings.Metadata.ItemAction = ItemActionOptions.KeepVersion
+                Me.mSettings.Metadata.ItemAction = ItemActionOptions.AddVersion
                 Me.mSettings.Metadata.ActionColumn = ""
                 Me.mSettings.FileOptions.VersionSuppressRequired = False
             ElseIf Me.RadioOverwriteAction.Checked Then
@@ -155,7 +155,7 @@ Friend Class TaskOptionsPage
                 Me.mSettings.Metadata.ActionColumn = ""
                 Me.mSettings.FileOptions.VersionSuppressRequired = False
             ElseIf Me.RadioSuppressVersion.Checked Then
-                Me.mSettings.Metadata.ItemAction = ItemActionOptions.SuppressVersion
+                Me.mSettings.Metadata.ItemAction = ItemActionOptions.Replace
                 Me.mSettings.Metadata.ActionColumn = ""
                 Me.mSettings.FileOptions.VersionSuppressRequired = True
             End If
@@ -187,13 +187,13 @@ Friend Class TaskOptionsPage
 
         ' If no radio is checked, this falls back to Discard.
         If Me.RadioCheckedOutKeep.Checked Then
-            Me.mSettings.FileOptions.UserCheckedOutAction = FileOptions.CheckedOutUserOptions.Keep
+            Me.mSettings.FileOptions.UserCheckedOutAction = FileOptions.CheckedOutUserOptions.LeaveAsIs
         ElseIf Me.RadioCheckedOutCheckIn.Checked Then
             Me.mSettings.FileOptions.UserCheckedOutAction = FileOptions.CheckedOutUserOptions.CheckIn
         ElseIf Me.RadioCheckedOutDiscard.Checked Then
-            Me.mSettings.FileOptions.UserCheckedOutAction = FileOptions.CheckedOutUserOptions.Discard
+            Me.mSettings.FileOptions.UserCheckedOutAction = FileOptions.CheckedOutUserOptions.Overwrite
         Else
-            Me.mSettings.FileOptions.UserCheckedOutAction = FileOptions.CheckedOutUserOptions.Discard
+            Me.mSettings.FileOptions.UserCheckedOutAction = FileOptions.CheckedOutUserOptions.Overwrite
         End If
 
         Navigator.IsDirty = True
@@ -207,7 +207,7 @@ Friend Class TaskOptionsPage
             ' The hint shows when any of the eight file or folder date and user options updates a
             ' system value, and only while the suppress option is enabled. Any failure reading the
             ' settings hides it.
-            Me.ErrorHintPanel.Visible = Not (Me.mSettings.Metadata.FileCreatedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdateSystemDate AndAlso Me.mSettings.Metadata.FileModifiedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdateSystemDate AndAlso Me.mSettings.Metadata.FileCreatedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdateSystemUser AndAlso Me.mSettings.Metadata.FileModifiedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdateSystemUser AndAlso Me.mSettings.Metadata.FolderCreatedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdateSystemDate AndAlso Me.mSettings.Metadata.FolderModifiedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdateSystemDate AndAlso Me.mSettings.Metadata.FolderCreatedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdateSystemUser AndAlso Me.mSettings.Metadata.FolderModifiedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdateSystemUser) And Me.RadioSuppressVersion.Enabled
+            Me.ErrorHintPanel.Visible = Not (Me.mSettings.Metadata.FileCreatedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate AndAlso Me.mSettings.Metadata.FileModifiedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate AndAlso Me.mSettings.Metadata.FileCreatedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate AndAlso Me.mSettings.Metadata.FileModifiedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate AndAlso Me.mSettings.Metadata.FolderCreatedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate AndAlso Me.mSettings.Metadata.FolderModifiedDateOptions = Pelvera.DocKIT.Controls.SystemDateUpdateOptions.DoNotUpdate AndAlso Me.mSettings.Metadata.FolderCreatedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate AndAlso Me.mSettings.Metadata.FolderModifiedByOptions = Pelvera.DocKIT.Controls.SystemUserUpdateOptions.DoNotUpdate) And Me.RadioSuppressVersion.Enabled
 
         Catch ex As Exception
             Me.ErrorHintPanel.Visible = False
