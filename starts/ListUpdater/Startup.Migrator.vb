@@ -12,6 +12,11 @@
 '                                                    ReImportFilter on the saved task, its history folder under the
 '                                                    given folder); OK saves the task's re-import file and marks the
 '                                                    task a re-import
+'     ListUpdater.exe activity <task> <task type> <run's activity log folder>
+'                                                    the task activity viewer of a run (039 Pelvera.XPlica.UIManagement.
+'                                                    TaskActivityViewer in its window Dialogs.ActivityLogViewerDialog), the
+'                                                    run handed in as the history record TaskValidationActivityController
+'                                                    (task, type, log folder), as its LoadActivityLogViewerDialog opens them
 ' A saved migrator task runs through 042 (AppTaskMonitor.exe).
 <Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("MigratorUI.Tests")>
 
@@ -21,12 +26,14 @@ Partial Module Startup
     Friend Function IsMigratorVerb(ByVal arguments() As String) As Boolean
         Return arguments.Length > 0 AndAlso (String.Equals(arguments(0), "migrate", StringComparison.OrdinalIgnoreCase) OrElse
                                              String.Equals(arguments(0), "publish", StringComparison.OrdinalIgnoreCase) OrElse
-                                             String.Equals(arguments(0), "reimport", StringComparison.OrdinalIgnoreCase))
+                                             String.Equals(arguments(0), "reimport", StringComparison.OrdinalIgnoreCase) OrElse
+                                             String.Equals(arguments(0), "activity", StringComparison.OrdinalIgnoreCase))
     End Function
 
     ''' <summary>Opens what the migrator's verb names; False when the arguments name nothing or the wizard was not finished.</summary>
     Friend Function RunMigrator(ByVal arguments() As String) As Boolean
         If arguments.Length = 4 AndAlso String.Equals(arguments(0), "reimport", StringComparison.OrdinalIgnoreCase) Then Return ShowReimportFilter(arguments(1), arguments(2), arguments(3))
+        If arguments.Length = 4 AndAlso String.Equals(arguments(0), "activity", StringComparison.OrdinalIgnoreCase) Then Return ShowTaskActivity(arguments(1), arguments(2), arguments(3))
         If arguments.Length <> 3 Then Return False
         If String.Equals(arguments(0), "publish", StringComparison.OrdinalIgnoreCase) Then Return ShowPublishWizard(arguments(1), arguments(2))
         Return ShowMigratorTaskWizard(arguments(1), arguments(2))
@@ -45,6 +52,19 @@ Partial Module Startup
         Using filter As New Pelvera.XPlica.UIManagement.ReImportFilter(settings, historyPath)
             Return filter.ShowDialog() = DialogResult.OK
         End Using
+    End Function
+
+    ''' <summary>Opens the task activity viewer for the run whose activity logs the folder holds; False when there is no such folder.</summary>
+    Friend Function ShowTaskActivity(ByVal taskName As String, ByVal taskType As String, ByVal activityLogFolder As String) As Boolean
+        If Not IO.Directory.Exists(activityLogFolder) Then Return False
+        ' The viewer appends the log files' names to the path.
+        Dim activityLogPath As String = activityLogFolder.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
+        Dim run As New Pelvera.XPlica.UIManagement.TaskValidationActivityController(taskName, taskType, String.Empty, String.Empty, String.Empty, String.Empty, activityLogPath)
+        Dim viewer As New Pelvera.XPlica.UIManagement.TaskActivityViewer(taskName, taskType)
+        Using window As New Pelvera.XPlica.UIManagement.Dialogs.ActivityLogViewerDialog(run, viewer)
+            window.ShowDialog()
+        End Using
+        Return True
     End Function
 
     ''' <summary>Opens the migrator's task wizard; True when it was finished (the task saved).</summary>

@@ -2960,8 +2960,9 @@ Namespace ExportWizard
         Public Shared Function [GetPropertyText]() As String
             Return NameOf([GetPropertyText])
         End Function
+        ' The agent settings file (HttpProxySettings) that 018's runner reads back (TaskRunnerCore.43.cs): one name.
         Public Shared Function [GetProxySettingsFileName]() As String
-            Return NameOf([GetProxySettingsFileName])
+            Return Pelvera.XPlica.Exporting.ProcessManagement.XPlicaProductInformation.HttpFile
         End Function
         Public Shared Function [GetQuoteMark]() As String
             Return NameOf([GetQuoteMark])
