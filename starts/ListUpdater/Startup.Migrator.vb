@@ -16,7 +16,7 @@
 '                                                    the task activity viewer of a run (039 Pelvera.XPlica.UIManagement.
 '                                                    TaskActivityViewer in its window Dialogs.ActivityLogViewerDialog), the
 '                                                    run handed in as the history record TaskValidationActivityController
-'                                                    (task, type, log folder), as its LoadActivityLogViewerDialog opens them
+'                                                    (task, type, log folder), whose LoadActivityLogViewerDialog opens them
 ' A saved migrator task runs through 042 (AppTaskMonitor.exe).
 <Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("MigratorUI.Tests")>
 
@@ -61,9 +61,7 @@ Partial Module Startup
         Dim activityLogPath As String = activityLogFolder.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
         Dim run As New Pelvera.XPlica.UIManagement.TaskValidationActivityController(taskName, taskType, String.Empty, String.Empty, String.Empty, String.Empty, activityLogPath)
         Dim viewer As New Pelvera.XPlica.UIManagement.TaskActivityViewer(taskName, taskType)
-        Using window As New Pelvera.XPlica.UIManagement.Dialogs.ActivityLogViewerDialog(run, viewer)
-            window.ShowDialog()
-        End Using
+        run.LoadActivityLogViewerDialog(run, viewer)
         Return True
     End Function
 

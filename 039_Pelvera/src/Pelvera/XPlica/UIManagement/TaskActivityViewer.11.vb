@@ -393,7 +393,7 @@ Namespace Pelvera.XPlica.UIManagement
         Sub LoadActivityLogViewerDialog(ByVal controller As ITaskActivityController, ByVal viewer As ITaskActivityViewer) Implements ITaskHistory.LoadActivityLogViewerDialog
             Dim logViewerDialog As New Dials.ActivityLogViewerDialog(controller, viewer)
             ' The dialog is modal, so this call returns only after the viewer dialog is closed.
-            logViewerDialog.ShowDialog(Me)
+            logViewerDialog.ShowDialog()
         End Sub
 
         ''' <summary>
