@@ -30,10 +30,11 @@ namespace ListExporter.Tests
             Pelvera.SPListX.TaskBase.TasksRoot = Path.Combine(work, "Tasks");
         }
 
-        private ListExport.ListExporter CreateExporter(TaskSettings settings, SPList list)
+        private ListExport.ListExporter CreateExporter(TaskSettings settings, SPList list, string siteUrl = null)
         {
             var credentials = new NetworkCredential(StandInSite.Login, StandInSite.Password, StandInSite.Domain);
-            var exporter = new ListExport.ListExporter(site.SiteUrl, site.SiteUrl, list.ID.ToString(), credentials, SPAuthenticationMode.Windows, false, false, "");
+            siteUrl = siteUrl ?? site.SiteUrl;
+            var exporter = new ListExport.ListExporter(siteUrl, siteUrl, list.ID.ToString(), credentials, SPAuthenticationMode.Windows, false, false, "");
             Set(exporter, "_taskoptions", settings);
             Set(exporter, "drDtpZ", new __n9571a7e38acef1757c493517.ExportContext(list));
             // The host's progress window listens to the engine's events.
@@ -106,7 +107,36 @@ namespace ListExporter.Tests
         [Fact]
         public void LibraryDocument_VersionRowIsWrittenToTheCsvMetadataFile()
         {
-            SPList library = OpenLibrary();
+            string[] lines = ExportDocumentToCsv(site.SiteUrl);
+            string separator = System.Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator;
+            string[] header = lines[0].Split(new[] { separator }, StringSplitOptions.None);
+            Assert.Contains("Title", header);
+            Assert.Contains("Modified", header);
+            // The earlier version's row (the current version's label is read under a hidden key): the document's
+            // url in the first column, one cell per header.
+            string[] row = lines[1].Split(new[] { separator }, StringSplitOptions.None);
+            Assert.Equal("/sites/test/" + StandInSite.LibraryTitle + "/readme.txt", row[0]);
+            Assert.Equal(header.Length, row.Length);
+        }
+
+        [Fact]
+        public void LibraryDocument_OnA2007Site_CsvRowCarriesTheDocumentUrlAsOn2010()
+        {
+            // The same store served as SharePoint 2007: the library's files come as rows of the web services' form.
+            int port = StandInSite.FreePort();
+            using (var server = new SharePointServer.StandInServer(new SharePointServer.ServerOptions { Port = port, Root = site.Root, Version = "12.0.0.6421" }))
+            {
+                server.Start();
+                string[] lines = ExportDocumentToCsv("http://127.0.0.1:" + port + "/sites/test");
+                string separator = System.Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator;
+                Assert.StartsWith("/sites/test/" + StandInSite.LibraryTitle + "/readme.txt" + separator, lines[1]);
+            }
+        }
+
+        /// <summary>ExportItem over the library's document with a CSV metadata file; the file's lines.</summary>
+        private string[] ExportDocumentToCsv(string siteUrl)
+        {
+            SPList library = OpenLibrary(siteUrl);
             SPFile document = null;
             foreach (SPFile file in library.Root.Files) document = file;
             var settings = new TaskSettings();
@@ -117,7 +147,7 @@ namespace ListExporter.Tests
             settings.Metadata.MetadataFileFormat = MetadataOptions.MetadataFileType.CSV;
             settings.Metadata.MetadataFileExportPath = output;
             Directory.CreateDirectory(output);
-            ListExport.ListExporter exporter = CreateExporter(settings, library);
+            ListExport.ListExporter exporter = CreateExporter(settings, library, siteUrl);
             exporter.PrepareOutputFolders();
             exporter.EnsureTemplateLoaded();
             Set(exporter, "isReady", true);
@@ -125,17 +155,7 @@ namespace ListExporter.Tests
             // The first item row opens the metadata file (ExportMetadata) and writes its header.
             exporter.ExportItem(output, document.Name, 1, new __n9571a7e38acef1757c493517.DocumentRecord(document), Guid.Empty, "");
             exporter.__n62b29913badc1e235d352426();
-
-            string[] lines = File.ReadAllLines(Assert.Single(Directory.GetFiles(output, "*.csv")));
-            string separator = System.Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator;
-            string[] header = lines[0].Split(new[] { separator }, StringSplitOptions.None);
-            Assert.Contains("Title", header);
-            Assert.Contains("Modified", header);
-            // The earlier version's row (the current version's label is read under a hidden key): the document's
-            // url in the first column, one cell per header.
-            string[] row = lines[1].Split(new[] { separator }, StringSplitOptions.None);
-            Assert.Equal("/sites/test/" + StandInSite.LibraryTitle + "/readme.txt", row[0]);
-            Assert.Equal(header.Length, row.Length);
+            return File.ReadAllLines(Assert.Single(Directory.GetFiles(output, "*.csv")));
         }
 
         [Fact]
@@ -168,10 +188,10 @@ namespace ListExporter.Tests
         }
 
         /// <summary>The seeded library as 032's object model reads it (through a manager past its parity check).</summary>
-        private SPList OpenLibrary()
+        private SPList OpenLibrary(string siteUrl = null)
         {
             string fileUrl = string.Empty;
-            SPWeb web = site.CreateManager().Connect(site.SiteUrl, ref fileUrl, null);
+            SPWeb web = site.CreateManager().Connect(siteUrl ?? site.SiteUrl, ref fileUrl, null);
             foreach (SPList list in web.Lists)
             {
                 if (list.Title == StandInSite.LibraryTitle) return list;

@@ -68,6 +68,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             row.SetAttribute("ows_" & pair.Key, FieldText(pair.Value))
                         Next
                         row.SetAttribute("ows_FSObjType", CStr(item.Id) & ";#" & If(isFolder, "1", "0"))
+                        ' FileRef as the web services give it, a lookup on the item id with no leading
+                        ' "/" ("5;#sites/a/Doc.docx"): the row's readers put the "/" back themselves.
+                        row.SetAttribute("ows_FileRef", CStr(item.Id) & ";#" & FieldText(ValueOf(values, "FileRef")).TrimStart("/"c))
                         result = New ListItemRequestResultEx(row)
                     Else
                         Dim texts As New Dictionary(Of String, String)
