@@ -2,7 +2,7 @@
 ' any name in this version (BlankTaskNavigator: URLSelectionPage, ItemsSelectionPage; MetadataFileNavigator and
 ' OneDriveMetadataFileNavigator: BatchFilePage; OneDriveBlankTaskNavigator: OneDriveURLSelectionPage). Plain pages on the wizard's FormView with the transitions the built Wizard/Pages have, each editing
 ' the task's part the navigators and the later pages read: the destination site (Site.URL; for OneDrive the admin
-' center, Site.AdminCenterURL), the incremental choice the
+' center, Site.AdminCenterURL), the items to import (ItemsToImport, which SelectItemsDialog fills), the incremental choice the
 ' navigators read after the items page changed (IncrementalMigrationDetails), the batch file (BatchFile) that the
 ' mapping load page offers as metadata. Their texts are the wizard's resource keys (placeholders: their own names).
 Imports Pelvera.Dockit.Importing.Model
@@ -191,22 +191,43 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
         End Sub
     End Class
 
-    ''' <summary>The items of a blank task: whether the run imports only what changed since the last import.</summary>
+    ''' <summary>
+    ''' The items of a blank task: the items to import and their destinations, picked in SelectItemsDialog (as the other
+    ''' version's items page, App/Filters/MoveFilesPage, opens its twin ImportForm) and shown from the task, and whether
+    ''' the run imports only what changed since the last import.
+    ''' </summary>
     Friend Class ItemsSelectionPage
         Inherits NavigatorPage
 
         Private ReadOnly IncrementalCheckBox As New CheckBox With {.Name = NameOf(IncrementalCheckBox), .Text = NameOf(IncrementalCheckBox), .AutoSize = True, .Location = New Point(12, 15)}
+        Private ReadOnly SelectItemsButton As New Button With {.Name = NameOf(SelectItemsButton), .Text = NameOf(SelectItemsButton), .AutoSize = True, .Location = New Point(12, 45)}
+        Private ReadOnly ItemsDataGridView As New DataGridView With {.Name = NameOf(ItemsDataGridView), .ReadOnly = True, .AllowUserToAddRows = False, .Location = New Point(12, 80), .Size = New Size(520, 220)}
 
         Public Sub New(ByVal viewName As String, ByVal settings As TaskSettings)
             MyBase.New(viewName, settings)
             AddHandler IncrementalCheckBox.CheckedChanged, Sub() IsDirty = True
-            Controls.Add(IncrementalCheckBox)
+            AddHandler SelectItemsButton.Click, AddressOf SelectItemsButton_Click
+            Controls.AddRange(New Control() {IncrementalCheckBox, SelectItemsButton, ItemsDataGridView})
         End Sub
 
         Public Overrides Sub Load()
             MyBase.Load()
             IncrementalCheckBox.Checked = TaskSettings.IncrementalMigrationDetails.PerformIncrementalMigration
+            ItemsDataGridView.DataSource = TaskSettings.ItemsToImport.ContentTable
             IsDirty = False
+        End Sub
+
+        ''' <summary>
+        ''' The dialog adds the picked items to the task's items under the destination chosen on the web the navigator
+        ''' connected (ISPSite; the OneDrive navigator holds none: the dialog's tree is then the admin center's).
+        ''' </summary>
+        Private Sub SelectItemsButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+            Dim site As ISPSite = TryCast(Navigator, ISPSite)
+            Using dialog As New Dialogs.SelectItemsDialog With {.Tasksettings = TaskSettings, .Web = If(site Is Nothing, Nothing, site.Web)}
+                dialog.ShowDialog(FindForm())
+            End Using
+            ItemsDataGridView.DataSource = Nothing
+            ItemsDataGridView.DataSource = TaskSettings.ItemsToImport.ContentTable
         End Sub
 
         ''' <summary>A changed choice marks the navigator dirty: it adds or removes the file options step.</summary>
