@@ -213,20 +213,19 @@ Namespace Pelvera.Dockit.UIManagement.Wizard.Pages
         Public Overrides Sub Load()
             MyBase.Load()
             IncrementalCheckBox.Checked = TaskSettings.IncrementalMigrationDetails.PerformIncrementalMigration
-            ItemsDataGridView.DataSource = TaskSettings.ItemsToImport.ContentTable
             IsDirty = False
         End Sub
 
         ''' <summary>
         ''' The dialog adds the picked items to the task's items under the destination chosen on the web the navigator
-        ''' connected (ISPSite; the OneDrive navigator holds none: the dialog's tree is then the admin center's).
+        ''' connected (ISPSite; the OneDrive navigator holds none: the dialog's tree is then the admin center's); the grid
+        ''' then shows the task's items.
         ''' </summary>
         Private Sub SelectItemsButton_Click(ByVal sender As Object, ByVal e As EventArgs)
             Dim site As ISPSite = TryCast(Navigator, ISPSite)
             Using dialog As New Dialogs.SelectItemsDialog With {.Tasksettings = TaskSettings, .Web = If(site Is Nothing, Nothing, site.Web)}
                 dialog.ShowDialog(FindForm())
             End Using
-            ItemsDataGridView.DataSource = Nothing
             ItemsDataGridView.DataSource = TaskSettings.ItemsToImport.ContentTable
         End Sub
 
