@@ -87,11 +87,8 @@ Public Class BlankWizardItemsTests
         File.WriteAllText(Path.Combine(source, "summary.txt"), "the summary")
         Dim web As Web = ConnectWeb()
         Dim destination As String = web.Lists.Single().Url & "/2024"
-        ' A file-system import task (the type whose items are keyed by source and destination), its items kept in memory:
-        ' read from a file, a new task's missing items file is reported to the checks of a run, which no run has
-        ' registered in the wizard (ItemsToImport.cs:123, TaskValidator.CheckSumUpdater is Nothing).
+        ' A file-system import task (the type whose items are keyed by source and destination).
         Dim task As New TaskSettings("", Res.TASK_COMMAND_LINE)
-        task.IsPagewiseWork = True
         Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "", .TaskType = Res.TASK_COMMAND_LINE, .ISNewTask = True, .ApplicationPath = _root}
         Dim pages As New List(Of String)
         Dim itemsShown As Integer = -1
