@@ -200,6 +200,9 @@ Partial Public Class ItemImportForm
     ''' </summary>
     Private Sub RestoreSourceSettings(ByVal c As Object, ByVal e As EventArgs) Handles OK_Button.Click
         SourceTabControl.SelectTab(ItemsTabPage)
+        ' As on Cancel, the grid is unbound before the rows are accepted on the status dialog's worker, whose
+        ' reset of the table would otherwise rebuild the grid's rows off the window's thread while it paints.
+        ItemsToImportGrid.DataSource = Nothing
         RunWithProgress(Nothing, StringTable.DecodeAt124568Len26())
         SearchCountItemLabel.Text = String.Empty
         If (Not String.IsNullOrEmpty(_currentUrl)) Then
