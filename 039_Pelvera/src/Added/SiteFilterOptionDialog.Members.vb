@@ -1,7 +1,5 @@
-' What the site options dialog (SiteFilterOptionDialog; ItemsExportView opens it also as SiteMigrationOptionDialog) reads
-' and no file declares: its process name and message texts are hidden class constants and string-table members, so
-' they are placeholders (each its own name); the page reads IsDontImportList, a choice this dialog does not offer, so
-' the lists are imported.
+' What the site options dialog (SiteFilterOptionDialog) reads and no file declares: its process name and message texts
+' are hidden class constants and string-table members, so they are placeholders (each its own name).
 
 Namespace Pelvera.XPlica.UIManagement
 
@@ -10,12 +8,6 @@ Namespace Pelvera.XPlica.UIManagement
         Private Const GETWEBTEMPLATES_TASK_SC_CREATION As String = "GETWEBTEMPLATES_TASK_SC_CREATION"
 
         Private ReadOnly rm As New DialogResourceStrings()
-
-        Public ReadOnly Property IsDontImportList() As Boolean
-            Get
-                Return False
-            End Get
-        End Property
 
         ''' <summary>The dialog's string table (placeholders: each text is its own name).</summary>
         Private NotInheritable Class DialogResourceStrings

@@ -405,6 +405,9 @@ Namespace Pelvera.SharePoint.Remoting
         SharepointServer2016 = SharePoint2016
         FileSystem = 9
         File = FileSystem
+        ' 039's site structure options dialog (SiteTraversalOptionDialog) names the services family (the first that the
+        ' client object model reads, as SPContentTypeCollection compares it) so.
+        SPVersionFamilySpServices = SharePoint2010
     End Enum
 
     Public Enum SPVersionType

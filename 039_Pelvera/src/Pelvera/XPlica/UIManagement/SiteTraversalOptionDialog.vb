@@ -1,6 +1,9 @@
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.XPlica.Exporting.ProcessManagement
+' The target web and its request manager under this dialog's names (032's SPWeb and HttpRequestManager).
+Imports Web = Pelvera.SharePoint.Remoting.SPWeb
+Imports RequestManager = Pelvera.SharePoint.Remoting.RequestManagement.HttpRequestManager
 
 Namespace Pelvera.XPlica.UIManagement
 Public Class SiteTraversalOptionDialog
@@ -95,11 +98,11 @@ Public Class SiteTraversalOptionDialog
     End Property
 
 
-    Public Property Web() As Stsadm.Web
+    Public Property Web() As Web
         Get
             Return _web
         End Get
-        Set(ByVal Value As Stsadm.Web)
+        Set(ByVal Value As Web)
             _web = Value
         End Set
     End Property
@@ -108,11 +111,11 @@ Public Class SiteTraversalOptionDialog
     ''' When Web is Nothing, this and TargetURL must be set before Refresh is pressed. Otherwise the
     ''' connection attempt fails and only a message box results.
     ''' </summary>
-    Public Property RequestManager() As Pelvera.SharePoint.Remoting.RequestManager
+    Public Property RequestManager() As RequestManager
         Get
             Return _requestManager
         End Get
-        Set(ByVal Value As Pelvera.SharePoint.Remoting.RequestManager)
+        Set(ByVal Value As RequestManager)
             _requestManager = Value
         End Set
     End Property
@@ -249,8 +252,8 @@ Public Class SiteTraversalOptionDialog
     Private _activateFeatures As Boolean = True
     Private _siteTemplateName As String = String.Empty
     Private templateList As New List(Of String)
-    Private _web As Stsadm.Web = Nothing
-    Private _requestManager As SharePoint.Remoting.RequestManager = Nothing
+    Private _web As Web = Nothing
+    Private _requestManager As RequestManager = Nothing
     Private _targetURL As String = String.Empty
     Private _sourceURL As String = String.Empty
 
@@ -520,7 +523,7 @@ Public Class SiteTraversalOptionDialog
         Try
             processStatusUpdater.OnProcessStatusUpdate(BlueprintConstants.CONNECT_TARGET)
 
-            Me._web = Me._requestManager.ConnectWeb(Me._targetURL, "", Nothing)
+            Me._web = Me._requestManager.Connect(Me._targetURL, "", Nothing)
         Catch ex As Exception
             MessageBox.Show(ex.Message, BlueprintConstants.ERR_TEXT_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
