@@ -21,7 +21,6 @@
 '    settings) that the pages fill with ReadXml.
 '  - the base's progress reporter (ProgressReporter, StatusDisplay) and its calls under this version's names; the
 '    GridHelper, CsvFormatter and ConnectionBuilder calls; the grid delegates the pages invoke on the UI thread.
-Imports System.Runtime.CompilerServices
 Imports System.Data
 Imports Pelvera.XPlica.Exporting.Schema
 
@@ -898,20 +897,5 @@ Namespace ExportWizard
             Return NameOf([TaskReport])
         End Function
     End Class
-
-End Namespace
-
-Namespace ActivityLogExport
-
-    ''' <summary>The task report the log tables write into their browser page: ActivityLogExport/TaskReportBuilder.vb is
-    ''' a repeat of the built TaskSummaryViewer (App.vbproj alias TaskReportBuilder), whose Load builds it.</summary>
-    Friend Module TaskReportBuilderCalls
-
-        <Extension()>
-        Public Sub BuildReport(ByVal viewer As Pelvera.XPlica.UIManagement.TaskSummaryViewer)
-            viewer.Load()
-        End Sub
-
-    End Module
 
 End Namespace

@@ -42,7 +42,12 @@ namespace Pelvera.XPlica
         ReplaceFilename = 8,
         // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
         // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
-        AsStaticText = SetManually, SetAsFixedValue = SetManually, AsXtract = TakeFromColumn, ImportValuesFromContentAsPerXMLMapping = TakeFromColumn, AsFile = TakeNameFromFile, SQLMapping = TakeNameFromList
+        AsStaticText = SetManually, SetAsFixedValue = SetManually, AsXtract = TakeFromColumn, ImportValuesFromContentAsPerXMLMapping = TakeFromColumn, AsFile = TakeNameFromFile, SQLMapping = TakeNameFromList,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        DefaultName = 9,
+        UseExistingValue = PreserveAfterEncoding,
+        UseSelectedColumns = TakeFromColumn
     }
 
     /// <summary>
@@ -113,7 +118,13 @@ namespace Pelvera.XPlica
         UseSharePointDefault = SharePointColumn,
         // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
         // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
-        DoNotUpdate = FromSource, FixedValue = FromSharePoint, AsStaticText = FromSharePoint, ImportValuesFromContentAsPerXMLMapping = ExternalColumn, AsReadOnly = ExternalColumn, SQLMapping = MapToExisting, UseXTRACTDefault = MapToExisting
+        DoNotUpdate = FromSource, FixedValue = FromSharePoint, AsStaticText = FromSharePoint, ImportValuesFromContentAsPerXMLMapping = ExternalColumn, AsReadOnly = ExternalColumn, SQLMapping = MapToExisting, UseXTRACTDefault = MapToExisting,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        CustomContentType = FromSharePoint,
+        UseExistingValue = FromSource,
+        UseSelectedColumns = ExternalColumn,
+        Skip = DoNotImport
     }
 
     /// <summary>
@@ -207,7 +218,13 @@ namespace Pelvera.XPlica
         PickFromFileFolderProperties = SharePointColumn,
         // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
         // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
-        DoNotUpdate = NotApplicable, SetAsFixedValue = Specified, AsStaticText = Specified, ImportValuesFromContentAsPerXMLMapping = ExternalColumn, AsOrigin = ExternalColumn, SQLMapping = TakeFromList, AsSpecific = TakeFromList
+        DoNotUpdate = NotApplicable, SetAsFixedValue = Specified, AsStaticText = Specified, ImportValuesFromContentAsPerXMLMapping = ExternalColumn, AsOrigin = ExternalColumn, SQLMapping = TakeFromList, AsSpecific = TakeFromList,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        CustomDate = Specified,
+        UseExistingValue = SharePointColumn,
+        UseSelectedColumns = ExternalColumn,
+        SetToDefaultDate = NotApplicable
     }
 
     /// <summary>
@@ -268,7 +285,13 @@ namespace Pelvera.XPlica
         UseSharePointUser = SharePointColumn,
         // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
         // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
-        DoNotUpdate = NotApplicable, SetAsFixedValue = Specified, AsStaticText = Specified, ImportValuesFromContentAsPerXMLMapping = ExternalColumn, AsOrigin = ExternalColumn, SQLMapping = TakeFromList, AsSpecificUser = TakeFromList
+        DoNotUpdate = NotApplicable, SetAsFixedValue = Specified, AsStaticText = Specified, ImportValuesFromContentAsPerXMLMapping = ExternalColumn, AsOrigin = ExternalColumn, SQLMapping = TakeFromList, AsSpecificUser = TakeFromList,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        CustomUser = Specified,
+        UseExistingValue = SharePointColumn,
+        UseSelectedColumns = ExternalColumn,
+        Skip = NotApplicable
     }
 
     /// <summary>
@@ -349,7 +372,13 @@ namespace Pelvera.XPlica
         AddToExistingCheckIn = Append,
         // The names that 039's template mappings window (ActivityLogReports.PermissionsForm) uses (another version's
         // vocabulary: fixed value, source data, alternate/SQL value, not updated) joined to this model's values.
-        DoNotUpdate = DoNotImport, AsStaticText = SpecificComment, AsXtract = FromSource, ImportValuesFromContentAsPerXMLMapping = FromSource, AsSpecific = Destinationonly, SQLMapping = Destinationonly
+        DoNotUpdate = DoNotImport, AsStaticText = SpecificComment, AsXtract = FromSource, ImportValuesFromContentAsPerXMLMapping = FromSource, AsSpecific = Destinationonly, SQLMapping = Destinationonly,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        DefaultComments = SpecificComment,
+        SkipComments = DoNotImport,
+        CommentsFromFile = FromSource,
+        SkipActionIfNoCheckInComments = 6
     }
 
     // Type of the Alternate value - File/Folder Created/Modified by/date

@@ -35,7 +35,12 @@ namespace Pelvera.XPlica.Exporting.Model
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             RetainRootAndAllDescendants = All,
             RetainRootOnly = None,
-            SetupIncludeDecendants = Specify
+            SetupIncludeDecendants = Specify,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            IncludeDescendents = All,
+            Contents_Only = Content,
+            MigrateTopFolderOnly = None
         }
     }
 }

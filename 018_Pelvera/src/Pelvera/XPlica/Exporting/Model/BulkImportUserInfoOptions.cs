@@ -23,7 +23,12 @@ namespace Pelvera.XPlica.Exporting.Model
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             Import = ImportAll,
             Ignore = None,
-            Overwrite = 3
+            Overwrite = 3,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            MigrateNewUsers_UpdateExistingUsers = ImportAll,
+            UpdateExistingUsers = Overwrite,
+            MigrateNewUsers = 4
         }
     }
 }

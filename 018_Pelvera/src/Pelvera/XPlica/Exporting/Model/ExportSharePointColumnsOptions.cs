@@ -23,6 +23,10 @@ namespace Pelvera.XPlica.Exporting.Model
         // The names that 039's publish wizard pages (ExportWizard MappingTemplatesPage, UI.Export.IncludeMetaData) use.
         AssociatedWithList = DoNotExport,
         AvailableOnEveryList = ExportAllUserDefined,
-        ManuallySpecify = ExportSelected
+        ManuallySpecify = ExportSelected,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        AllSharePointColumns = ExportAllUserDefined,
+        SelectedSharePointColumns = ExportSelected
     }
 }

@@ -39,7 +39,12 @@ namespace Pelvera.XPlica.Exporting.Model
             // check it back in, discard the previous version (overwrite it).
             Leave = LeaveAsIs,
             Remove = CheckIn,
-            Discard = Overwrite
+            Discard = Overwrite,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            SkipCheckedOutFiles = LeaveAsIs,
+            ForceCheckOutAndUpdateFiles = Overwrite,
+            ExportFilesAsNewVersions = 5
         }
 
         public enum DocumentStatusOptions
@@ -49,7 +54,11 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             AddAlwaysNotSame = 2,
-            AddAlwaysSameLib = 3
+            AddAlwaysSameLib = 3,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            Approved = 4,
+            MajorVersion = CheckIn
         }
 
         public enum DocumentVersioningOptions
@@ -71,7 +80,13 @@ namespace Pelvera.XPlica.Exporting.Model
             KeepVersion = MajorCheckIn,
             MinorMajorVersion = MinorCheckIn,
             NoVersion = LeaveAsIs,
-            ModifyExistingVersion = 6
+            ModifyExistingVersion = 6,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            ReplaceAllVersions = 7,
+            DoNotOverwriteVersions = LeaveAsIs,
+            ExportAsMajorVersion = MajorCheckIn,
+            ExportAsMinorVersion = MinorCheckIn
         }
 
         public enum ExistingFileSettingsOptions
@@ -101,7 +116,14 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's check-in options page (App/Export/Ui) uses.
             Append = PrependOrAppend,
             SkipFile = DontOverwrite,
-            CreateNewVersions = CreateNewVersion
+            CreateNewVersions = CreateNewVersion,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            ReplaceAllFileVersions = Overwrite,
+            SkipIfExists = DontOverwrite,
+            MergeVersions = NewVersions,
+            RenameWithPrependAppendText = PrependOrAppend,
+            UpdateAsNewVersion = CreateNewVersion
         }       
 
         public enum ExportVersionType
@@ -129,7 +151,14 @@ namespace Pelvera.XPlica.Exporting.Model
             NVersion = LastNVersions,
             NDaysOld = LastNDaysVersions,
             // The name that 039's check-in options page (App/Export/Ui) uses.
-            AllVersionsAsSingleUnit = AllVersions
+            AllVersionsAsSingleUnit = AllVersions,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            ExportAllAvailableVersion = AllVersions,
+            VersionRange = SpecificVersions,
+            ExportNVersions = LastNVersions,
+            ExportLastNMajorVersions = 8,
+            CurrentVersion = LatestVersion
         }
 
 

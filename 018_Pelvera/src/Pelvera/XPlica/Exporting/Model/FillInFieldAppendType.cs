@@ -21,6 +21,11 @@ namespace Pelvera.XPlica.Exporting.Model
         // The names that 039's publish wizard pages (ExportWizard MappingTemplatesPage, UI.Export.IncludeMetaData) use.
         ReplaceContent = Overwrite,
         AppendContentInNewLine = AppendDestination,
-        AppendContentInSameLine = AppendSource
+        AppendContentInSameLine = AppendSource,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        DoNotAppendValue = DoNotAddNewValues,
+        PrependValue = 5,
+        AppendValue = AlwaysAddNewValues
     }
 }

@@ -13,6 +13,9 @@ namespace Pelvera.XPlica.Exporting.Model
         CreateAsNew = CreateNew,
         UpdateExisting = Update,
         // The name that 039's migration item page (App\Export\Ui\MigrationItemPage) uses for its update radio.
-        UpdateInDifferentLocation = Update
+        UpdateInDifferentLocation = Update,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        UseExistingWebItem = Update
     }
 }

@@ -50,7 +50,11 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's migration item page (App\Export\Ui\MigrationItemPage) uses: replace everything, or
             // update the item (a new version) keeping its read-only fields.
             OverrideEverything = Overwrite,
-            DontOverwriteReadOnlyField = CreateNewVersion
+            DontOverwriteReadOnlyField = CreateNewVersion,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            MergeItems = CreateNewVersion,
+            OverwriteItems = Overwrite
         }
 
         public ItemOptions()

@@ -18,6 +18,10 @@ namespace Pelvera.XPlica.Exporting.Model
         None = DoNotImport,
         All = ImportAll,
         Custom = ImportSelected,
-        CustomNotIncluding = IgnoreSelected
+        CustomNotIncluding = IgnoreSelected,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        ExistingTasks = 6,
+        SavedQueryResult = 7
     }
 }

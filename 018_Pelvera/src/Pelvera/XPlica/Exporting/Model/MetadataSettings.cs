@@ -24,7 +24,10 @@ namespace Pelvera.XPlica.Exporting.Model
             AppendSourceValuesToTheExistingValues,
             // The names that 039's task wizard pages use (Askme: the choice is left to the run).
             Ignore = DontOverwrite,
-            Askme = AppendSourceValuesToTheExistingValues + 1
+            Askme = AppendSourceValuesToTheExistingValues + 1,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            SkipIfExists = DontOverwrite
         }
 
         /// <summary>

@@ -16,6 +16,10 @@ namespace Pelvera.XPlica.Exporting.Model
         NoAttachments = DoNotMigrate,
         LatestVersion = MigrateFromSharePoint,
         NewFile = 2,
-        CreateNewVersion = 3
+        CreateNewVersion = 3,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        MigrateAttachments = MigrateFromSharePoint,
+        SkipAttachments = DoNotMigrate
     }
 }

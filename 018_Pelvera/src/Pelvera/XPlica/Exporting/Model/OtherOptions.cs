@@ -26,7 +26,13 @@ namespace Pelvera.XPlica.Exporting.Model
             ExportAll = All,
             ExportLatest = CurrentVersion,
             ExportMajor = LastMajor,
-            ExportNone = 4
+            ExportNone = 4,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            export_last_nMajor_versions = LastMajor,
+            export_nversions = LastMajorAndMinor,
+            export_all_available_versions = All,
+            current_version = CurrentVersion
         }
     }
     
@@ -56,7 +62,12 @@ namespace Pelvera.XPlica.Exporting.Model
             // included with the additional entries its hidden box asks for (a value of its own).
             Include = All,
             Exclude = None,
-            IncludeAdditional = 5
+            IncludeAdditional = 5,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            UseUniquePermissionSettings = All,
+            UseParentsFolderSecurity = None,
+            UseParentsItemSecurity = 6
         }
     }
 
@@ -84,7 +95,11 @@ namespace Pelvera.XPlica.Exporting.Model
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             SourceToDestination = Append,
             Major = 3,
-            Minor = 4
+            Minor = 4,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            DoNotOverwriteVersion = Ignore,
+            MergeVersion = Append
         }
     }
 }

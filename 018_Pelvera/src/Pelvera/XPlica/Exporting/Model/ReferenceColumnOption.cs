@@ -15,6 +15,9 @@ namespace Pelvera.XPlica.Exporting.Model
         // The names that 039's reference settings dialog (ReferenceSelection\ReferenceSettingsDialog) uses.
         Common = UseCommonReference,
         Individual = UseSpecificReference,
-        Template = UseDefaultTemplate
+        Template = UseDefaultTemplate,
+        // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+        // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+        Use_Template = UseDefaultTemplate
     }
 }

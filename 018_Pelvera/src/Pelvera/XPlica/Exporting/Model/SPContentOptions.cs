@@ -49,7 +49,10 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
             // Replace and Skip; a name with no meaning here is a value of its own).
             Do = Migrate,
-            DoNothing = DoNotMigrate
+            DoNothing = DoNotMigrate,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            ExportAllAlerts = Migrate
         }
 
         public enum AlertsConflict
@@ -63,7 +66,11 @@ namespace Pelvera.XPlica.Exporting.Model
             // Replace and Skip; a name with no meaning here is a value of its own).
             Update = Merge,
             Copy = Replace,
-            Override = Skip
+            Override = Skip,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            OverwriteAlerts = Replace,
+            SkipConflictingAlerts = Skip
         }
 
         public enum WorkflowSettings
@@ -76,7 +83,10 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
             // Replace and Skip; a name with no meaning here is a value of its own).
             Do = Migrate,
-            DoNothing = DoNotMigrate
+            DoNothing = DoNotMigrate,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            Skip = DoNotMigrate
         }
 
         public enum WorkflowTypes
@@ -98,7 +108,12 @@ namespace Pelvera.XPlica.Exporting.Model
             // Replace and Skip; a name with no meaning here is a value of its own).
             DoNothing = None,
             SharePoint2007 = 5,
-            SharePoint2010 = 6
+            SharePoint2010 = 6,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            Migrate_All_Workflows = Both,
+            Migrate_All_Custom_Workflows = 7,
+            Migrate_All_SharePoint_Default_Workflows = 8
         }
 
         /// <summary>
@@ -113,7 +128,10 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
             // Replace and Skip; a name with no meaning here is a value of its own).
             Update = Skip,
-            Copy = Replace
+            Copy = Replace,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            OverwriteWorkflows = Replace
         }
     }
 }

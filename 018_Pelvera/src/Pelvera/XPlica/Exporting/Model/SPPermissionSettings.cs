@@ -53,7 +53,11 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
             // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
             SamePermission = Migrate,
-            DifferentPermission = 2
+            DifferentPermission = 2,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            Migrate_permissions = Migrate,
+            Skip_all_permissions = DoNotMigrate
         }
 
         public enum updateObjectsOption
@@ -65,7 +69,10 @@ namespace Pelvera.XPlica.Exporting.Model
             updateIfAvailable = Update,
             OverWriteIfAvailable = Overwrite,
             // The names that 039's task wizard pages use.
-            AlwasyUpdate = Update
+            AlwasyUpdate = Update,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            updateByDefault = 3
         }
 
         public enum ListInheritanceOption

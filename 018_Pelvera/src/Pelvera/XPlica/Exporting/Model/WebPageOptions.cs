@@ -43,7 +43,10 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
             // Replace and Skip; a name with no meaning here is a value of its own).
             Add = Migrate,
-            DoNothing = DoNotMigrate
+            DoNothing = DoNotMigrate,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            Overwrite = Migrate
         }
 
         public enum HomePageOptions
@@ -59,7 +62,10 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
             // Replace and Skip; a name with no meaning here is a value of its own).
             Add = AssignFromSource,
-            DoNothing = DestinationDefault
+            DoNothing = DestinationDefault,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            Overwrite = AssignFromSource
         }
 
         public enum ThemeOptions
@@ -77,7 +83,10 @@ namespace Pelvera.XPlica.Exporting.Model
             // The names that 039's publish wizard SharePoint options page uses (conflict choices matched by its radios Keep,
             // Replace and Skip; a name with no meaning here is a value of its own).
             Add = Migrate,
-            DoNothing = DoNotMigrate
+            DoNothing = DoNotMigrate,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            Overwrite = Migrate
         }
     }
         /// <summary>

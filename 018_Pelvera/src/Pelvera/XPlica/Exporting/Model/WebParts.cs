@@ -89,7 +89,11 @@ namespace Pelvera.XPlica.Exporting.Model
             // Replace and Skip; a name with no meaning here is a value of its own).
             DoNothing = Retain,
             Update = Replace,
-            Override = Close
+            Override = Close,
+            // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+            // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+            Overwrite_existing_webparts = Replace,
+            Skip_existing_webparts = Retain
         }
 		/// <summary>
 		/// Unlike the fields below, the WebpartOptions fields have no initializer and take the
@@ -131,7 +135,11 @@ namespace Pelvera.XPlica.Exporting.Model
 		    // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
 		    // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
 		    All = Include,
-		    None = Ignore
+		    None = Ignore,
+			// The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
+			// an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
+			SkipMigrateWebParts = Ignore,
+			MigrateWebParts = Include
 		}
 
 		[XmlAttribute()]
