@@ -213,6 +213,15 @@ namespace Pelvera.DocKIT.AllList.Updating
                 _resultTable.Columns.Add(column, typeof(string));
             }
             _selectedAction = _currentModule == MigrationSettings.Constants.ModuleEnum.Folder ? _taskSettings.Metadata.FolderAction : _taskSettings.Metadata.ItemAction;
+            // 022's library wizard saves its options page's choices (UpdateViews/FileVersionStatusView.Save) under names
+            // of its own; a new version or none is the task's FileOptions.VersionSuppressRequired.
+            switch (_selectedAction)
+            {
+                case ItemActionOptions.InsertNewItems: _selectedAction = ItemActionOptions.CreateNew; break;
+                case ItemActionOptions.UpdateWithTracking:
+                case ItemActionOptions.UpdateWithOutFileVersion: _selectedAction = ItemActionOptions.Update; break;
+                case ItemActionOptions.OverwriteItems: _selectedAction = ItemActionOptions.OverwriteItem; break;
+            }
             _selAction = _selectedAction.ToString();
             // A document import names each row's file by its disk path (UpdateRunner.3); other tasks by the item's ID.
             _strParameterColumnName = IsDocumentImport ? FileOrFolderPath : Consts.CSV_ID;
