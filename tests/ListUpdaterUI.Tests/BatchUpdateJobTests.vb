@@ -46,7 +46,8 @@ Public Class BatchUpdateJobTests
                 Next
                 context.ExecuteQuery()
             End Using
-            ' The lookup file (the page reads it under its lower-cased name: MappingLoadOption.vb, ProcessStart): its key column (CSV_ID, the lookup model's ID column) names each row's item.
+            ' The lookup file (the page reads it under its lower-cased name, MappingLoadOption.vb:613: a lower-case folder
+            ' here): its key column (CSV_ID, the lookup model's ID column) names each row's item.
             Dim lookupFile As String = Path.Combine(root, "contacts.csv")
             IO.File.WriteAllText(lookupFile, "CSV_ID,Status" & vbCrLf & "2,Closed" & vbCrLf & "1,Done" & vbCrLf)
 
@@ -86,7 +87,7 @@ Public Class BatchUpdateJobTests
                                     Dim settings As TaskSettings = DirectCast(wizard.Navigator, ITaskContext).TaskSettings
                                     settings.DestinationSite.URL = SiteUrl
                                     settings.DestinationSite.TargetLibraryUrl = "Lists/Contacts"
-                                    ' Browse: what follows its file dialog (Mono's file dialog can't be answered here).
+                                    ' Browse: what follows its file dialog (MappingLoadOption.vb:661-677; Mono's file dialog can't be answered here).
                                     lookup.txtFileName.Text = lookupFile
                                     If Not lookup.cmdViewExtractedMetadata.Enabled Then
                                         If extracting Then Return
