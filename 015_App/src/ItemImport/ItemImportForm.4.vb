@@ -295,8 +295,11 @@ Partial Public Class ItemImportForm
     Private Sub LoadSourceViews(ByVal sender As Object, ByVal e As ListChangeEventArgs) Handles SourceTreeView.ListChange
         Dim viewItem As ExportItems.SourceViewMenuItem
         Try
-            SourceViewOptions.Enabled = True
-            SourceViewList.Text = String.Empty
+            ' ListChange is raised on the tree's loading thread, so the menu is set on the UI thread.
+            Me.Invoke(New MethodInvoker(Sub()
+                                            SourceViewOptions.Enabled = True
+                                            SourceViewList.Text = String.Empty
+                                        End Sub))
             ' Clear runs through Invoke so the items are removed on the UI thread.
             Me.Invoke(New MethodInvoker(AddressOf SourceViewList.Items.Clear))
 

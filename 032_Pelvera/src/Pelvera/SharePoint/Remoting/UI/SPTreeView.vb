@@ -384,8 +384,10 @@ Namespace Pelvera.SharePoint.Remoting.UI
 
         Private Sub processStatusUpdater_ProcessStart(ByVal sender As Object, ByVal e As ProcessStartEventArgs) Handles processUpdater.ProcessStart
             Try
-                Me.BeginUpdate()
-                If Me.IsUpdationEnabled Then Me.SubView.BeginUpdate()
+                RunOnControlThread(Sub()
+                                       Me.BeginUpdate()
+                                       If Me.IsUpdationEnabled Then Me.SubView.BeginUpdate()
+                                   End Sub)
 
                 'Find the process start information object
                 If Not e.ProcessStartInfo Is Nothing Then
@@ -414,9 +416,17 @@ Namespace Pelvera.SharePoint.Remoting.UI
 
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPTreeView", "processStatusUpdater_ProcessStart", ex.Message)
             Finally
-                If Me.IsUpdationEnabled Then Me.SubView.EndUpdate()
-                Me.EndUpdate()
+                RunOnControlThread(Sub()
+                                       If Me.IsUpdationEnabled Then Me.SubView.EndUpdate()
+                                       Me.EndUpdate()
+                                   End Sub)
             End Try
+        End Sub
+
+        ' ProcessStart is raised on the status dialog's thread; BeginUpdate, EndUpdate and Refresh
+        ' are window calls, so they run on the control's thread, as the node additions do.
+        Private Sub RunOnControlThread(ByVal work As MethodInvoker)
+            If Me.InvokeRequired Then Me.Invoke(work) Else work()
         End Sub
 
         Private Sub processStatusUpdater_ProcessCancel(ByVal sender As Object, ByVal e As ProcessCancelEventArgs) Handles processUpdater.ProcessCancel
@@ -532,8 +542,10 @@ Namespace Pelvera.SharePoint.Remoting.UI
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPTreeView", "InitializeRootNode", ex.Message)
             Finally
-                Me.EndUpdate()
-                MyBase.Refresh()
+                RunOnControlThread(Sub()
+                                       Me.EndUpdate()
+                                       MyBase.Refresh()
+                                   End Sub)
                 processUpdater.MarqueeStyle = False
             End Try
         End Sub

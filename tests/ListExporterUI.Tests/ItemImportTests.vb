@@ -1,0 +1,202 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports Microsoft.SharePoint.Client.StandIn
+Imports Newtonsoft.Json.Linq
+Imports Pelvera.SharePoint.Remoting
+Imports Pelvera.SharePoint.Remoting.RequestManagement
+Imports Pelvera.SPListX.Exporting.Model
+
+' Job 5, the items editor (015 ItemImport.ItemImportForm) as the export-items pages open it: the task and the connected
+' source web set, then ShowDialog. Shown loads the source site's tree; the user picks a document in the list beside it
+' and presses Add, which puts it into the task's items to export with the export folder; OK keeps the rows, Cancel
+' drops them. The site is on the SharePoint stand-in (127.0.0.1, a free port).
+Public Class ItemImportTests
+    Implements IDisposable
+
+    Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "ListExporterUI.Tests", "items-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _siteUrl As String
+    Private ReadOnly _server As SharePointServer.StandInServer
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Path.Combine(_root, "store"))
+        Directory.CreateDirectory(Path.Combine(_root, "log"))
+        Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text).ErrorLogPath = Path.Combine(_root, "log")
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        _siteUrl = "http://127.0.0.1:" & port & "/sites/source"
+        _server = New SharePointServer.StandInServer(New SharePointServer.ServerOptions With {.Port = port, .Root = Path.Combine(_root, "store"), .Version = "14.0.0.7015"})
+        SiteStore.CreateList(SiteStore.EnsureWeb(_siteUrl, "Source", "TEST\admin"), "Contracts", 101)
+        File.WriteAllText(Path.Combine(SiteStore.HostFolder("127.0.0.1"), SharePointServer.Authenticator.AccountsFile),
+            New JArray(New JObject(New JProperty("LoginName", "TEST\admin"), New JProperty("Password", "admin-pw"), New JProperty("Provider", "windows"))).ToString())
+        Using context As New Microsoft.SharePoint.Client.ClientContext(_siteUrl)
+            context.Web.GetFolderByServerRelativeUrl("/sites/source/Contracts").Files.Add(New Microsoft.SharePoint.Client.FileCreationInformation With {.Url = "budget.txt", .Content = Text.Encoding.UTF8.GetBytes("budget"), .Overwrite = True})
+            context.ExecuteQuery()
+        End Using
+        _server.Start()
+    End Sub
+
+    ''' <summary>
+    ''' The web as a site page leaves it once 032's request-parity check has let the request manager through (the test
+    ''' begins behind that check): the plain constructor, Windows credentials, its protocol managers.
+    ''' </summary>
+    Private Shared Function ConnectWeb(ByVal url As String) As SPWeb
+        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase
+        Dim manager As HttpRequestManager = CType(Activator.CreateInstance(GetType(HttpRequestManager), True), HttpRequestManager)
+        Dim setField = Sub(name As String, value As Object) GetType(HttpRequestManager).GetField(name, flags).SetValue(manager, value)
+        setField("_credentials", New NetworkCredential("admin", "admin-pw", "TEST"))
+        setField("_provider", StsProvider.Default)
+        setField("_authenticationMode", Pelvera.SharePoint.Remoting.AuthenticationManagement.AuthenticationMode.Windows)
+        For Each kind As Type In New Type() {GetType(SoapRequestManager), GetType(RestRequestManager), GetType(CSOMRequestManager), GetType(RpcRequestManager)}
+            setField("_remoteManager" & kind.Name.Replace("RequestManager", ""), Activator.CreateInstance(kind, flags, Nothing, New Object() {manager}, Nothing))
+        Next
+        Return manager.Connect(url)
+    End Function
+
+    Private Shared Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
+        Dim until As DateTime = DateTime.Now.AddSeconds(20)
+        While Not condition() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Return condition()
+    End Function
+
+    Private Shared Function FindNode(ByVal nodes As TreeNodeCollection, ByVal text As String) As TreeNode
+        For Each node As TreeNode In nodes
+            If node.Text = text Then Return node
+            Dim found As TreeNode = FindNode(node.Nodes, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' One visit of the editor: the user picks the library's document in the list beside the source site's tree,
+    ''' presses Add and closes the editor with the given button. Returns the dialog result, the export folder the
+    ''' editor showed and the title of the document.
+    ''' </summary>
+    Private Function AddDocumentThenClose(ByVal editor As ItemImport.ItemImportForm, ByVal closeButton As Button, ByRef exportFolder As String, ByRef documentTitle As String) As DialogResult
+        Dim task As TaskSettings = editor.TaskSettings
+        Dim rowsBefore As Integer = task.ExportItems.ContentTable.Rows.Count
+        Dim failure As Exception = Nothing
+        Dim folder As String = Nothing
+        Dim title As String = Nothing
+        ' The editor's own Shown handler (tree, destination folder) runs before this one.
+        Dim shown As Boolean = False
+        Dim onShown As EventHandler = Sub(sender, e) shown = True
+        AddHandler editor.Shown, onShown
+        Dim user As New Timer With {.Interval = 200}
+        Dim until As DateTime = DateTime.Now.AddSeconds(60)
+        AddHandler user.Tick, Sub()
+                                  ' The user waits until the editor is shown, alone (its status dialogs closed), with the site's library.
+                                  If DateTime.Now < until AndAlso (Not shown OrElse Application.OpenForms.Count > 1 OrElse FindNode(editor.SourceTreeView.Nodes, "Contracts") Is Nothing) Then Return
+                                  user.Stop()
+                                  Try
+                                      editor.SourceTreeView.SelectedNode = FindNode(editor.SourceTreeView.Nodes, "Contracts")
+                                      Dim isDocument As Func(Of ListViewItem, Boolean) = Function(i) DirectCast(i.Tag, Pelvera.SharePoint.Remoting.UI.SPTreeNode).AbsoluteUrl = _siteUrl & "/Contracts/budget.txt"
+                                      Assert.True(WaitFor(Function() Application.OpenForms.Count = 1 AndAlso editor.SourceListView.Items.Cast(Of ListViewItem)().Any(isDocument)))
+                                      Dim document As ListViewItem = editor.SourceListView.Items.Cast(Of ListViewItem)().First(isDocument)
+                                      title = document.Text
+                                      ' The user clicks into the list (its focus tells the editor to add the list's selection).
+                                      editor.SourceListView.Focus()
+                                      document.Selected = True
+                                      folder = editor.DestinationURLTextBox.Text
+                                      editor.Add_Button.PerformClick()
+                                      Assert.Equal(rowsBefore + 1, task.ExportItems.ContentTable.Rows.Count)
+                                      ' The grid shows the added row before the user closes the editor.
+                                      Assert.True(WaitFor(Function() Application.OpenForms.Count = 1 AndAlso editor.ItemsToImportGrid.Rows.Count = rowsBefore + 1))
+                                      closeButton.PerformClick()
+                                  Catch ex As Exception
+                                      failure = ex
+                                  Finally
+                                      If failure IsNot Nothing Then editor.DialogResult = DialogResult.Cancel
+                                  End Try
+                              End Sub
+        user.Start()
+        ' A message box (a refused check, a fault shown by a window's thread-exception handler) is noted and closed, so that the test ends.
+        Dim unexpected As New List(Of String)
+        Dim watchdog As New Timer With {.Interval = 500}
+        AddHandler watchdog.Tick, Sub()
+                                      For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                          If f IsNot editor AndAlso Not f.GetType().Name.Contains("StatusDialog") Then
+                                              unexpected.Add(f.Text)
+                                              f.Close()
+                                          End If
+                                      Next
+                                  End Sub
+        watchdog.Start()
+        Dim faults As New List(Of String)
+        Dim onFault As Threading.ThreadExceptionEventHandler = Sub(sender, e) faults.Add(e.Exception.ToString())
+        AddHandler Application.ThreadException, onFault
+        Dim result As DialogResult
+        Try
+            result = editor.ShowDialog()
+            ' The window's queue is emptied (its last paints) before the test goes on.
+            Application.DoEvents()
+        Finally
+            RemoveHandler Application.ThreadException, onFault
+            RemoveHandler editor.Shown, onShown
+            user.Dispose()
+            watchdog.Dispose()
+        End Try
+        Assert.Null(failure)
+        Assert.True(faults.Count = 0, String.Join(Environment.NewLine, faults))
+        Assert.Empty(unexpected)
+        exportFolder = folder
+        documentTitle = title
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' The editor as the export-items page opens it (one editor for the page's life, the task and the connected source
+    ''' web handed in): a visit closed with Cancel drops the document it added; the next, closed with OK, keeps it in
+    ''' the task's items with the export folder and the document's title.
+    ''' </summary>
+    <Fact>
+    Public Sub AddPutsThePickedDocumentIntoTheTasksItemsOkKeepsItCancelDropsIt()
+        ' A task of the engine's items-list mode (013's hidden-table name, read through its own table): only that mode
+        ' keys the items table by item and location. The wizard's task types are placeholders (README).
+        Dim task As New TaskSettings()
+        task.SetExportMode(CStr(GetType(TaskSettings).Assembly.GetType("ListExport.StringTable").GetMethod("ReadStringAt2820Len8", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)))
+        task.SourceSite.URL = _siteUrl
+        Dim web As SPWeb = ConnectWeb(_siteUrl)
+        Dim exportFolder As String = Nothing
+        Dim documentTitle As String = Nothing
+
+        Using editor As New ItemImport.ItemImportForm()
+            editor.TaskSettings = task
+            editor.SourceWeb = web
+            editor.IsDirty = True
+            ' The connection the editor's Go button makes (a request manager behind the parity check), from an earlier visit.
+            editor.SourceTreeView.SetRequestManager(web.RequestManager)
+
+            Assert.Equal(DialogResult.Cancel, AddDocumentThenClose(editor, editor.Cancel_Button, exportFolder, documentTitle))
+            Assert.Empty(task.ExportItems.ContentTable.Rows)
+
+            ' The page opens the same editor again (its tree as the first visit left it).
+            Assert.Equal(DialogResult.OK, AddDocumentThenClose(editor, editor.OK_Button, exportFolder, documentTitle))
+        End Using
+
+        ' The task's items: index, item address, export folder, title, folder traversal, …, node type, remarks.
+        Dim row As Data.DataRow = Assert.Single(task.ExportItems.ContentTable.Rows.Cast(Of Data.DataRow)())
+        Assert.Equal(_siteUrl & "/Contracts/budget.txt", row(1))
+        Assert.Equal(exportFolder, row(2))
+        Assert.Equal(documentTitle, row(3))
+        Assert.Equal(Data.DataRowState.Unchanged, row.RowState)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _server.Dispose()
+        Pelvera.Windows.Application.Logging.ErrorLog.CloseErrorLogWriter(Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter)
+        Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Nothing)
+        Try
+            Directory.Delete(_root, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+End Class
