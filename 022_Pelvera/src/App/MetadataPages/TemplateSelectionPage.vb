@@ -107,7 +107,7 @@ Public Class TemplateSelectionPage
     Private Sub AdvancedSettingsButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AdvancedSettingsButton.Click
 
 
-        Dim objAdvancedSettingsDlg As New __nfff6a304e160f7b224013cf8.AdvancedSettingsDialog(True)
+        Dim objAdvancedSettingsDlg As New PipeServices.TemplateManagerDialog(True)
         objAdvancedSettingsDlg.ShowDialog(Me)
         ' After the dialog closes, both lists are rebuilt, using the action names that
         ' ActionRaised switches on.
@@ -130,11 +130,11 @@ Public Class TemplateSelectionPage
         Dim SelectionAD As String
         SelectionAD = TemplateComboBox.SelectedItem.ToString()
         LockTemplateMapping = MappingSettings.__n7c6805c69d6f2747d1d935f8(TemplateComboBox.SelectedItem.ToString())
-        Dim dttemplate As DataSet = LockTemplateMapping.__naea938de1915a5c97a85215a()
+        Dim dttemplate As DataSet = LockTemplateMapping.LoadData()
 
         ' The mapping button shows only when the template's file exists under the application path
         ' and its mapping has at least one table.
-        EditMappingButton.Visible = File.Exists(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.bik() & SelectionAD & UiStrings.bil()) And dttemplate.Tables.Count > 0
+        EditMappingButton.Visible = File.Exists(AppPaths.GetApplicationFolder() & UiStrings.bik() & SelectionAD & UiStrings.bil()) And dttemplate.Tables.Count > 0
         Me.IsDirty = True
 
     End Sub
@@ -154,10 +154,10 @@ Public Class TemplateSelectionPage
         ' The mapping is read again for the current selection instead of using
         ' LockTemplateMapping, because building the template list also overwrites that field.
         Dim templateMapping As MappingSettings = MappingSettings.__n7c6805c69d6f2747d1d935f8(TemplateComboBox.SelectedItem.ToString())
-        Dim dttemplate As DataSet = templateMapping.__naea938de1915a5c97a85215a()
+        Dim dttemplate As DataSet = templateMapping.LoadData()
         If dttemplate.Tables.Count > 0 Then
 
-            Dim objMappingDlg As New c.MappingEditorDialog(ProxyViewSettings, dttemplate)
+            Dim objMappingDlg As New CredentialDialogs.ValidationDialog(ProxyViewSettings, templateMapping)
             objMappingDlg.ShowDialog(Me)
 
         End If
@@ -180,9 +180,9 @@ Public Class TemplateSelectionPage
             _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bhv(), Nothing)
             _taskRunner.__n8ac99317c1eaf9a81127e756(Me, UiStrings.bid(), Nothing)
 
-            ' UseLookup selects the embedded option, and every other value selects the separate
+            ' First selects the embedded option, and every other value selects the separate
             ' option.
-            If ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.UseLookup Then
+            If ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.First Then
                 EmbeddedMetadataRadioButton.Checked = True
             Else
                 SeparateMetadataRadioButton.Checked = True
@@ -257,12 +257,12 @@ Public Class TemplateSelectionPage
             Dim strTemplate As String
             strTemplate = TemplateComboBox.SelectedItem.ToString()
             ' The comparison ignores case. A match is stored with UiStrings.bhy()'s own casing as
-            ' BuiltIn, and any other name is stored exactly as shown, as userDefined.
+            ' New1, and any other name is stored exactly as shown, as Existing.
             If String.Equals(strTemplate, UiStrings.bhy(), StringComparison.InvariantCultureIgnoreCase) Then
-                ProxyViewSettings.Lookup.MappingOption = MappingOptions.BuiltIn
+                ProxyViewSettings.Lookup.MappingOption = MappingOptions.New1
                 ProxyViewSettings.Lookup.TemplateName = UiStrings.bhy()
             Else
-                ProxyViewSettings.Lookup.MappingOption = MappingOptions.userDefined
+                ProxyViewSettings.Lookup.MappingOption = MappingOptions.Existing
                 ProxyViewSettings.Lookup.TemplateName = strTemplate
             End If
 
@@ -285,14 +285,14 @@ Public Class TemplateSelectionPage
 
 
             If EmbeddedMetadataRadioButton.Checked Then
-                ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.UseLookup
+                ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.First
             Else
-                ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.UseCustom
+                ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.None
             End If
             If EmbeddedMetadataRadioButton.Checked Then
-                ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.UseLookup
+                ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.First
             Else
-                ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.UseCustom
+                ProxyViewSettings.Lookup.MetadataOption = MetadataOptions.None
             End If
 
         Catch objError As Exception
@@ -333,9 +333,9 @@ Public Class TemplateSelectionPage
                     ' This call is made with True here and with False in Finally, so the pair
                     ' stays balanced when listing fails.
                     _taskRunner.__n31a2719482419b0b956ec4ca(True)
-                    If Directory.Exists(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.bhx()) Then
+                    If Directory.Exists(AppPaths.GetApplicationFolder() & UiStrings.bhx()) Then
 
-                        Dim arrlist As String() = Directory.GetDirectories(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.bhx())
+                        Dim arrlist As String() = Directory.GetDirectories(AppPaths.GetApplicationFolder() & UiStrings.bhx())
                         ' The list is cleared only when the folder exists. Otherwise the earlier
                         ' items stay and are topped up below.
                         TemplateComboBox.Items.Clear()
@@ -356,11 +356,11 @@ Public Class TemplateSelectionPage
                     ' Or evaluates all three tests. If the folder is missing or either default
                     ' template is absent from the list, the missing defaults are created and
                     ' added, so both appear even without the folder.
-                    If Not Directory.Exists(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.bhx()) Or Not TemplateComboBox.Items.Contains(UiStrings.bhy()) Or Not TemplateComboBox.Items.Contains(UiStrings.bhz()) Then
+                    If Not Directory.Exists(AppPaths.GetApplicationFolder() & UiStrings.bhx()) Or Not TemplateComboBox.Items.Contains(UiStrings.bhy()) Or Not TemplateComboBox.Items.Contains(UiStrings.bhz()) Then
                         Try
                             If Not TemplateComboBox.Items.Contains(UiStrings.bhy()) Then
                                 LockTemplateMapping = MappingSettings.__n7c6805c69d6f2747d1d935f8(UiStrings.bhy())
-                                LockTemplateMapping.__nae8954d00b42c4f72eb3491d()
+                                LockTemplateMapping.CreateMapping()
                                 TemplateComboBox.Items.Add(UiStrings.bhy())
                             End If
                             If Not TemplateComboBox.Items.Contains(UiStrings.bhz()) Then
@@ -372,24 +372,24 @@ Public Class TemplateSelectionPage
                                 ' gets UiStrings.bhy().
                                 LockTemplateMapping.MetadataSettings.ImportFileCreatedDate = True
                                 LockTemplateMapping.MetadataSettings.ImportFileModifiedDate = True
-                                LockTemplateMapping.MetadataSettings.FileCreatedDateOptions = SystemDateUpdateOptions.SystemDate
+                                LockTemplateMapping.MetadataSettings.FileCreatedDateOptions = SystemDateUpdateOptions.FileSystem
                                 LockTemplateMapping.MetadataSettings.FileCreatedDate = UiStrings.bfq()
                                 LockTemplateMapping.MetadataSettings.AlternateFileCreatedDate = UiStrings.bhy()
 
-                                LockTemplateMapping.MetadataSettings.FileModifiedDateOptions = SystemDateUpdateOptions.SystemDate
+                                LockTemplateMapping.MetadataSettings.FileModifiedDateOptions = SystemDateUpdateOptions.FileSystem
                                 LockTemplateMapping.MetadataSettings.FileModifiedDate = UiStrings.bfp()
                                 LockTemplateMapping.MetadataSettings.AlternateFileModifiedDate = UiStrings.bhy()
 
                                 LockTemplateMapping.MetadataSettings.ImportFolderCreatedDate = True
                                 LockTemplateMapping.MetadataSettings.ImportFolderModifiedDate = True
-                                LockTemplateMapping.MetadataSettings.FolderCreatedDateOptions = SystemDateUpdateOptions.SystemDate
+                                LockTemplateMapping.MetadataSettings.FolderCreatedDateOptions = SystemDateUpdateOptions.FileSystem
                                 LockTemplateMapping.MetadataSettings.FolderCreatedDate = UiStrings.bfq()
                                 LockTemplateMapping.MetadataSettings.AlternateFolderCreatedDate = UiStrings.bhy()
 
-                                LockTemplateMapping.MetadataSettings.FolderModifiedDateOptions = SystemDateUpdateOptions.SystemDate
+                                LockTemplateMapping.MetadataSettings.FolderModifiedDateOptions = SystemDateUpdateOptions.FileSystem
                                 LockTemplateMapping.MetadataSettings.FolderModifiedDate = UiStrings.bfp()
                                 LockTemplateMapping.MetadataSettings.AlternateFolderModifiedDate = UiStrings.bhy()
-                                LockTemplateMapping.__nae8954d00b42c4f72eb3491d()
+                                LockTemplateMapping.CreateMapping()
                                 TemplateComboBox.Items.Add(UiStrings.bhz())
 
                             End If
@@ -432,8 +432,8 @@ Public Class TemplateSelectionPage
                     MetadataComboBox.Items.Add(UiStrings.bie())
 
 
-                    If Directory.Exists(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.bif()) Then
-                        Dim arrlist As String() = Directory.GetFiles(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.bif())
+                    If Directory.Exists(AppPaths.GetApplicationFolder() & UiStrings.bif()) Then
+                        Dim arrlist As String() = Directory.GetFiles(AppPaths.GetApplicationFolder() & UiStrings.bif())
                         Dim ItemPath As String
                         If arrlist.Length > 0 Then
                             Dim objFile As FileInfo
@@ -447,9 +447,9 @@ Public Class TemplateSelectionPage
                     End If
 
 
-                    If Directory.Exists(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.big()) Then
+                    If Directory.Exists(AppPaths.GetApplicationFolder() & UiStrings.big()) Then
 
-                        Dim arrlist As String() = Directory.GetFiles(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.big())
+                        Dim arrlist As String() = Directory.GetFiles(AppPaths.GetApplicationFolder() & UiStrings.big())
                         If arrlist.Length > 0 Then
                             Dim ItemPath As String
                             Dim objFile As FileInfo
@@ -461,9 +461,9 @@ Public Class TemplateSelectionPage
 
                     End If
 
-                    If Directory.Exists(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.bih()) Then
+                    If Directory.Exists(AppPaths.GetApplicationFolder() & UiStrings.bih()) Then
 
-                        Dim arrlist As String() = Directory.GetFiles(ReportingFramework.AppPaths.__n7e8286fcb9486e9e54fdd690() & UiStrings.bih())
+                        Dim arrlist As String() = Directory.GetFiles(AppPaths.GetApplicationFolder() & UiStrings.bih())
                         If arrlist.Length > 0 Then
 
                             Dim ItemPath As String
