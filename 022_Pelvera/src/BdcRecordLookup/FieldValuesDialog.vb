@@ -16,7 +16,7 @@ Partial Friend Class FieldValuesDialog
 
 #Region "IMPLEMENTATION PROPERTIES AND EVENTS"
     Private WithEvents processStatusUpdater As  _
-        New ProcessStatusUpdater(True, ProcessStartThreadUsage.ProcessStartEventHandler)
+        New ProcessStatusUpdater(True, ProcessStartThreadUsage.BackgroundThread)
 
 #End Region
 
