@@ -5,7 +5,6 @@ Imports Pelvera.Windows.Application
 Imports Pelvera.Windows.Application.Logging
 
 Namespace ActivityExport
-    <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class MetadataMappingForm
         Inherits System.Windows.Forms.Form
         Implements AppEnvironmentHost.IDesignerHost, AppEnvironmentHost.IDesignerState, AppEnvironmentHost.IMappingHost, AppEnvironmentHost.IFormComponents

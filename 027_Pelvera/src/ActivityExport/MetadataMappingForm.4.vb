@@ -8,7 +8,6 @@ Imports Pelvera.DocKIT.Controls
 Imports TaskWizard
 
 Namespace ActivityExport
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MetadataMappingForm
     Inherits Form
     Implements AppEnvironmentHost.IDesignerHost, AppEnvironmentHost.IDesignerState, AppEnvironmentHost.IMappingHost, AppEnvironmentHost.IFormComponents

@@ -6,7 +6,6 @@ Imports Pelvera.Windows.Application.Logging
 #End Region
 
 Namespace ActivityExport
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class MetadataMappingForm
     Inherits System.Windows.Forms.Form
 

@@ -317,17 +317,17 @@ Partial Public Class MetadataMappingForm
     ''' "Next" moves toward index 0 and "previous" moves toward itemCount - 1. With currentItemIndex
     ''' 0 there is no next. With itemCount 5 and index 4 there is no previous.
     ''' </summary>
-    Public Function CanMoveNext() As Boolean
+    Public Function CanMoveNext() As Boolean Implements AppEnvironmentHost.IMappingHost.CanMoveNext
         Return currentItemIndex > 0
     End Function
 
-    Public Function CanMovePrevious() As Boolean
+    Public Function CanMovePrevious() As Boolean Implements AppEnvironmentHost.IMappingHost.CanMovePrevious
         ' itemCount is a separate field from Items.Count. SelectCurrentItem checks the real bounds
         ' again.
         Return itemCount - 1 > currentItemIndex
     End Function
 
-    Public Function DoNext() As Boolean
+    Public Function DoNext() As Boolean Implements AppEnvironmentHost.IMappingHost.DoNext
         Dim result As Boolean = False
         If CanMoveNext() Then
             ' Moving "next" decrements the index. The selection state is then refreshed again
@@ -345,15 +345,15 @@ Partial Public Class MetadataMappingForm
     ''' File approval (row 14) counts as enabled unless its option text equals UiText.dnd(). Row 6
     ''' follows the same rule for folders.
     ''' </summary>
-    Public Function IsFileContentApprovalEnabled() As Boolean
+    Public Function IsFileContentApprovalEnabled() As Boolean Implements AppEnvironmentHost.IMappingHost.IsFileContentApprovalEnabled
         Return Not (ItemsToMapListView.Items(14).SubItems(1).Text = UiText.dnd())
     End Function
 
-    Public Function IsFolderContentApprovalEnabled() As Boolean
+    Public Function IsFolderContentApprovalEnabled() As Boolean Implements AppEnvironmentHost.IMappingHost.IsFolderContentApprovalEnabled
         Return Not (ItemsToMapListView.Items(6).SubItems(1).Text = UiText.dnd())
     End Function
 
-    Public Function DoPrevious() As Boolean
+    Public Function DoPrevious() As Boolean Implements AppEnvironmentHost.IMappingHost.DoPrevious
         Dim result As Boolean = False
         If CanMovePrevious() Then
             ' Moving "previous" increments the index.
@@ -366,7 +366,7 @@ Partial Public Class MetadataMappingForm
         Return result
     End Function
 
-    Public Function DoSelect(ByVal destinationText As String) As Boolean
+    Public Function DoSelect(ByVal destinationText As String) As Boolean Implements AppEnvironmentHost.IMappingHost.DoSelect
         Dim result As Boolean = False
         ' Only items in the third group are searched. The match trims the input and ignores case,
         ' and the first match wins. currentItemIndex takes the item's index in the whole list, not
@@ -424,7 +424,7 @@ Partial Public Class MetadataMappingForm
         MetadataSettingsHolder.__nae8954d00b42c4f72eb3491d()
     End Sub
 
-    Public Property Destination() As String
+    Public Property Destination() As String Implements AppEnvironmentHost.IFormComponents.Destination
         Get
             Return destinationValue
         End Get
@@ -433,7 +433,7 @@ Partial Public Class MetadataMappingForm
         End Set
     End Property
 
-    Public Property SourceType() As String
+    Public Property SourceType() As String Implements AppEnvironmentHost.IFormComponents.SourceType
         Get
             Return sourceTypeValue
         End Get
@@ -442,7 +442,7 @@ Partial Public Class MetadataMappingForm
         End Set
     End Property
 
-    Public Property Source() As String
+    Public Property Source() As String Implements AppEnvironmentHost.IFormComponents.Source
         Get
             Return sourceValue
         End Get
@@ -451,7 +451,7 @@ Partial Public Class MetadataMappingForm
         End Set
     End Property
 
-    Public Property AlternateValue() As String
+    Public Property AlternateValue() As String Implements AppEnvironmentHost.IFormComponents.AlternateValue
         Get
             Return alternateValueText
         End Get
@@ -460,7 +460,7 @@ Partial Public Class MetadataMappingForm
         End Set
     End Property
 
-    Public Property ISFile() As Boolean
+    Public Property ISFile() As Boolean Implements AppEnvironmentHost.IFormComponents.ISFile
         Get
             Return isFileItem
         End Get
@@ -573,7 +573,7 @@ Partial Public Class MetadataMappingForm
         End Try
     End Sub
 
-    Public Property PermissionMappingTable() As DataTable
+    Public Property PermissionMappingTable() As DataTable Implements AppEnvironmentHost.IDesignerState.PermissionMappingTable
         Get
             Return permissionMapTable
         End Get

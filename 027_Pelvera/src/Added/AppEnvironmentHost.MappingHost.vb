@@ -10,8 +10,8 @@ Namespace AppEnvironmentHost
         ''' <summary>Writes a mapping row (destination, source type, source value, alternate value); isFile: the
         ''' file mapping, else the folder mapping.</summary>
         Sub ModifyListView(ByVal destination As String, ByVal sourceType As String, ByVal sourceValue As String, ByVal alternateValue As String, ByVal isFile As Boolean)
-        Sub DoNext()
-        Sub DoPrevious()
+        Function DoNext() As Boolean
+        Function DoPrevious() As Boolean
         Function CanMoveNext() As Boolean
         Function CanMovePrevious() As Boolean
         Function IsFileContentApprovalEnabled() As Boolean
@@ -20,11 +20,11 @@ Namespace AppEnvironmentHost
 
     ''' <summary>The selected mapping row's values.</summary>
     Public Interface IFormComponents
-        ReadOnly Property Destination As String
-        ReadOnly Property Source As String
-        ReadOnly Property SourceType As String
-        ReadOnly Property AlternateValue As String
-        ReadOnly Property ISFile As Boolean
+        Property Destination As String
+        Property Source As String
+        Property SourceType As String
+        Property AlternateValue As String
+        Property ISFile As Boolean
     End Interface
 
 End Namespace
