@@ -179,7 +179,9 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement15
 
     public static class XPlicaTaskType
     {
-        public const string ExportOperationViaCSV = nameof(ExportOperationViaCSV);
+        // The task type whose items table ExportItemsDataFile builds and saves to the task's CSV file: the migrator
+        // task wizard's own type, under the name it saves its task with (039 LibraryTaskWizard, "Default").
+        public const string ExportOperationViaCSV = "Default";
     }
 
     public static class ExportTaskSettings

@@ -5,8 +5,8 @@ Namespace Pelvera.XPlica.UIManagement.Wizards
     Partial Friend NotInheritable Class Resources
         Public Const [_ApplyAll] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.ApplyAll
         Public Const [_ApplyAllFilterOptions] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.ApplyAllFilters
-        Public Const [_ApplyAllMetadataOptions] As String = NameOf([_ApplyAllMetadataOptions])
-        Public Const [_ApplyAllOption] As String = NameOf([_ApplyAllOption])
+        Public Const [_ApplyAllMetadataOptions] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.IsVersionFetchDateNotUpdate
+        Public Const [_ApplyAllOption] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.ApplyAll
         Public Const [_BackSlash] As String = NameOf([_BackSlash])
         Public Const [_CalculateAllItemCount] As String = NameOf([_CalculateAllItemCount])
         Public Const [_CalculateAllSiteCount] As String = NameOf([_CalculateAllSiteCount])
@@ -21,7 +21,7 @@ Namespace Pelvera.XPlica.UIManagement.Wizards
         Public Const [_CreateUnavailableFolder] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.CreateUnAvailableFolder
         Public Const [_DFMDateFormat] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.DateFormat
         Public Const [_DFMTimeFormat] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.TimeFormat
-        Public Const [_Deleted] As String = NameOf([_Deleted])
+        Public Const [_Deleted] As String = NameOf(DataRowState.Deleted)
         Public Const [_ExistingOption] As String = NameOf([_ExistingOption])
         Public Const [_FilterGroupId] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.GroupID
         Public Const [_FilterItemId] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.ItemID
@@ -41,19 +41,19 @@ Namespace Pelvera.XPlica.UIManagement.Wizards
         Public Const [_Migrate] As String = NameOf([_Migrate])
         Public Const [_RefreshItems] As String = NameOf([_RefreshItems])
         Public Const [_Replace] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.Replace
-        Public Const [_ResourceRoot] As String = NameOf([_ResourceRoot])
-        Public Const [_ResourceRootImageIndex] As String = NameOf([_ResourceRootImageIndex])
+        Public Const [_ResourceRoot] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.BaseType
+        Public Const [_ResourceRootImageIndex] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.ItemType
         Public Const [_SelectListWarning] As String = NameOf([_SelectListWarning])
         Public Const [_Settings] As String = NameOf([_Settings])
         Public Const [_ShowSites] As String = NameOf([_ShowSites])
-        Public Const [_SiteOption] As String = NameOf([_SiteOption])
-        Public Const [_SiteProperty] As String = NameOf([_SiteProperty])
+        Public Const [_SiteOption] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.SourceWebTemplate
+        Public Const [_SiteProperty] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.TargetWebTemplate
         Public Const [_SiteTemplateName] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.SiteTemplate
         Public Const [_SiteUrlEmpty] As String = NameOf([_SiteUrlEmpty])
-        Public Const [_Source] As String = NameOf([_Source])
-        Public Const [_SourceURL] As String = NameOf([_SourceURL])
+        Public Const [_Source] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.SourcePath
+        Public Const [_SourceURL] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.AdminCenterURL
         Public Const [_Subsites] As String = NameOf([_Subsites])
-        Public Const [_Target] As String = NameOf([_Target])
+        Public Const [_Target] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.DestinationPath
         Public Const [_TheMetadataFileDoesNotExist] As String = NameOf([_TheMetadataFileDoesNotExist])
         Public Const [_Traversal] As String = NameOf([_Traversal])
         Public Const [_TraversalOption] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.TraversalOption
