@@ -274,7 +274,11 @@ namespace Pelvera.SPListX.Exporting.Model
             Xml = XML,
 
             // 015's metadata page reads this other version's Excel XML kind (shown as the XML option).
-            Excel_XML = 7
+            Excel_XML = 7,
+
+            // 015's other metadata page (MetadataExportPages/MetadataExportPage) offers an HTML file; no writer of this
+            // engine has a case for it (EvriBex/j8osm.2.5.cs:761, j8osm.11.cs:23): a run gets no metadata writer, hence no file.
+            HTML = 8
 
         }
 
