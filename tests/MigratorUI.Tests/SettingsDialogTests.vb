@@ -69,4 +69,39 @@ Public Class SettingsDialogTests
         End Using
     End Sub
 
+    ' What the agent settings dialog saves is what the runner reads into the batch options it reaches 040's agent with
+    ' (TaskRunnerCore.43.cs:67-77, at the start of its run). No first-commit window opens the dialog: it is opened directly.
+    <Fact>
+    Public Sub AgentSettingsSaveIsWhatTheRunnerTakesIntoTheBatchOptions()
+        ' Server names of this run alone: a file left by another run under either name can't pass.
+        Dim run As String = Guid.NewGuid().ToString("N")
+        Using dialog As New MetadataViewer.SharePointSettingsForm()
+            dialog.Show()
+            Find(Of TextBox)(dialog, ExportWizard.Strings2.GetSourceServerTextBoxName()).Text = "source-" & run
+            Find(Of TextBox)(dialog, ExportWizard.Strings2.GetSourcePortTextBoxName()).Text = "9091"
+            Find(Of TextBox)(dialog, ExportWizard.Strings2.GetTargetServerTextBoxName()).Text = "target-" & run
+            Find(Of TextBox)(dialog, ExportWizard.Strings2.GetTargetPortTextBoxName()).Text = "9092"
+            Find(Of Button)(dialog, ExportWizard.Strings2.GetSaveButtonName()).PerformClick()
+            Assert.Equal(DialogResult.OK, dialog.DialogResult)
+        End Using
+
+        ' The runner as 018's tests create it, with the task settings its run loads; its run step (internal) reads the file.
+        Dim runner As New Exporting.ProcessManagement.TaskRunnerCore("", "", False, False, False, Nothing, Nothing, _
+            Global.Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.Default, _
+            Global.Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.Default, Nothing, Nothing)
+        Dim task As Exporting.Model.TaskSettings = Exporting.Model.TaskSettings.CreateInstance("", "")
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        GetType(Exporting.ProcessManagement.TaskRunnerCore).GetField("_taskSettings", flags).SetValue(runner, task)
+        Try
+            GetType(Exporting.ProcessManagement.TaskRunnerCore).GetMethod("BeginExportProcess", flags).Invoke(runner, Nothing)
+        Catch ex As Reflection.TargetInvocationException
+            ' After the read the run counts the rows of the task's batch file, which this task has none of.
+        End Try
+
+        Assert.Equal("source-" & run, task.BatchOptions.SourceServerName)
+        Assert.Equal("9091", task.BatchOptions.SourcePortAddress)
+        Assert.Equal("target-" & run, task.BatchOptions.DestinationServerName)
+        Assert.Equal("9092", task.BatchOptions.DestinationPortAddress)
+    End Sub
+
 End Class
