@@ -464,9 +464,13 @@ Partial Friend NotInheritable Class MessageText
     Public Const [bxl] As String = NameOf([bxl])
     Public Const [bxm] As String = NameOf([bxm])
     Public Const [bxn] As String = NameOf([bxn])
-    Public Const [bxo] As String = NameOf([bxo])
+    Public Shared Function [bxo]() As String
+        Return NameOf([bxo])
+    End Function
     Public Const [bxp] As String = NameOf([bxp])
-    Public Const [bxq] As String = NameOf([bxq])
+    Public Shared Function [bxq]() As String
+        Return NameOf([bxq])
+    End Function
     Public Const [bxr] As String = NameOf([bxr])
     Public Const [bxs] As String = NameOf([bxs])
     Public Const [bxt] As String = NameOf([bxt])

@@ -9,7 +9,7 @@ Imports Pelvera.DocKIT.AllList.Updating.Schema
 
 Namespace ExportTaskViews
 Partial Public Class ExportTaskPage
-    Inherits AppHost.__nc3601d0239e189703d00cf4d
+    Inherits Pelvera.DMS.Controls.TaskActivityViewerBase
 
     Private statisticsSection As __neca58f4f5e79f521473f012b
     Private detailsSection As __neca58f4f5e79f521473f012b
@@ -50,24 +50,24 @@ Partial Public Class ExportTaskPage
         TaskName = newTaskName
         TaskType = newTaskType
 
-        __n2f3b1440e35d6d6775d29dee = New List(Of NroIQZ.X04Xc)
+        __n2f3b1440e35d6d6775d29dee = New List(Of IActivityPageView)
 
         statisticsSection = New __neca58f4f5e79f521473f012b(MessageText.cqo())
-        CType(statisticsSection, NroIQZ.X04Xc).Description = MessageText.cra()
+        CType(statisticsSection, IActivityPageView).Description = MessageText.cra()
         statisticsSection.BannerText = MessageText.crb()
 
         detailsSection = New __neca58f4f5e79f521473f012b(MessageText.cqq())
-        CType(detailsSection, NroIQZ.X04Xc).Description = MessageText.crc()
+        CType(detailsSection, IActivityPageView).Description = MessageText.crc()
         detailsSection.BannerText = MessageText.crd()
         detailsSection.FooterText = MessageText.cre()
 
-        detailsGrid = CType(CType(detailsSection, NroIQZ.X04Xc).ContentView, DataGridView)
+        detailsGrid = CType(CType(detailsSection, IActivityPageView).ContentView, DataGridView)
         AddHandler detailsGrid.DoubleClick, AddressOf OnGridDoubleClick
         AddHandler detailsGrid.KeyDown, AddressOf OnGridKeyDown
         AddHandler detailsGrid.MouseUp, AddressOf OnGridMouseUp
 
         activitySection = New FilterableGridSection(MessageText.cqs())
-        CType(activitySection, NroIQZ.X04Xc).Description = MessageText.crf()
+        CType(activitySection, IActivityPageView).Description = MessageText.crf()
         activitySection.BannerText = MessageText.crg()
 
         activityFilter = CType(CType(activitySection, __nbec8abae0917a0e0aa42811c).FilterControl, ToolStripComboBox)
@@ -89,11 +89,11 @@ Partial Public Class ExportTaskPage
         AddHandler activityIgnoredButton.CheckedChanged, AddressOf OnActivityOptionChanged
 
         settingsSection = New __neca58f4f5e79f521473f012b(MessageText.cqt())
-        CType(settingsSection, NroIQZ.X04Xc).Description = MessageText.crh()
+        CType(settingsSection, IActivityPageView).Description = MessageText.crh()
         settingsSection.BannerText = MessageText.cri()
 
         sourceSection = New FilterableGridSection(MessageText.cqv())
-        CType(sourceSection, NroIQZ.X04Xc).Description = MessageText.crj()
+        CType(sourceSection, IActivityPageView).Description = MessageText.crj()
         sourceSection.BannerText = MessageText.crk()
 
         sourceFilter = CType(CType(sourceSection, __nbec8abae0917a0e0aa42811c).FilterControl, ToolStripComboBox)
@@ -113,7 +113,7 @@ Partial Public Class ExportTaskPage
         AddHandler sourceSuccessButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
         metadataSection = New FilterableGridSection(MessageText.cji())
-        CType(metadataSection, NroIQZ.X04Xc).Description = MessageText.crl()
+        CType(metadataSection, IActivityPageView).Description = MessageText.crl()
         metadataSection.BannerText = MessageText.crm()
 
         metadataFilter = CType(CType(metadataSection, __nbec8abae0917a0e0aa42811c).FilterControl, ToolStripComboBox)
@@ -133,27 +133,27 @@ Partial Public Class ExportTaskPage
         AddHandler metadataSuccessButton.CheckedChanged, AddressOf OnMetadataOptionChanged
 
         reportSection = New WebSection(MessageText.cae())
-        CType(reportSection, NroIQZ.X04Xc).Description = MessageText.crn()
+        CType(reportSection, IActivityPageView).Description = MessageText.crn()
         reportSection.BannerText = MessageText.cro()
 
-        AddHandler CType(CType(reportSection, NroIQZ.X04Xc).ContentView, WebBrowser).Navigating, AddressOf OnReportNavigating
+        AddHandler CType(CType(reportSection, IActivityPageView).ContentView, WebBrowser).Navigating, AddressOf OnReportNavigating
 
         helpSection = New WebSection(MessageText.cqx())
-        CType(helpSection, NroIQZ.X04Xc).Description = ""
+        CType(helpSection, IActivityPageView).Description = ""
         helpSection.BannerText = MessageText.crp()
 
-        __n2f3b1440e35d6d6775d29dee.Add(CType(statisticsSection, NroIQZ.X04Xc))
+        __n2f3b1440e35d6d6775d29dee.Add(CType(statisticsSection, IActivityPageView))
         ' The details section is added only for the blj() task type. The same check gates the
         ' details sheet in ExportToWorkbook and the summary block in LoadStatistics.
         If newTaskType = MessageText.blj() Then
-            __n2f3b1440e35d6d6775d29dee.Add(CType(detailsSection, NroIQZ.X04Xc))
+            __n2f3b1440e35d6d6775d29dee.Add(CType(detailsSection, IActivityPageView))
         End If
-        __n2f3b1440e35d6d6775d29dee.Add(CType(sourceSection, NroIQZ.X04Xc))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(metadataSection, NroIQZ.X04Xc))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(activitySection, NroIQZ.X04Xc))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(settingsSection, NroIQZ.X04Xc))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(reportSection, NroIQZ.X04Xc))
-        __n2f3b1440e35d6d6775d29dee.Add(CType(helpSection, NroIQZ.X04Xc))
+        __n2f3b1440e35d6d6775d29dee.Add(CType(sourceSection, IActivityPageView))
+        __n2f3b1440e35d6d6775d29dee.Add(CType(metadataSection, IActivityPageView))
+        __n2f3b1440e35d6d6775d29dee.Add(CType(activitySection, IActivityPageView))
+        __n2f3b1440e35d6d6775d29dee.Add(CType(settingsSection, IActivityPageView))
+        __n2f3b1440e35d6d6775d29dee.Add(CType(reportSection, IActivityPageView))
+        __n2f3b1440e35d6d6775d29dee.Add(CType(helpSection, IActivityPageView))
 
         __nc61e5f238f318db99886c974(True)
         __n8097b0987646645d30f73520(True)
@@ -168,7 +168,7 @@ Partial Public Class ExportTaskPage
         MyBase.Initialize(pageViewName)
         Select Case pageViewName
             Case MessageText.cqo()
-                Dim grid As DataGridView = CType(CType(Me.statisticsSection, NroIQZ.X04Xc).ContentView, DataGridView)
+                Dim grid As DataGridView = CType(CType(Me.statisticsSection, IActivityPageView).ContentView, DataGridView)
                 WindowRedrawLock.bFim7Z(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
@@ -184,7 +184,7 @@ Partial Public Class ExportTaskPage
                 grid.BackgroundColor = Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
 
             Case MessageText.cqq()
-                Dim grid As DataGridView = CType(CType(Me.detailsSection, NroIQZ.X04Xc).ContentView, DataGridView)
+                Dim grid As DataGridView = CType(CType(Me.detailsSection, IActivityPageView).ContentView, DataGridView)
                 WindowRedrawLock.bFim7Z(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
@@ -201,7 +201,7 @@ Partial Public Class ExportTaskPage
                 WindowRedrawLock.bFim7Z(IntPtr.Zero)
 
             Case MessageText.cji()
-                Dim grid As DataGridView = CType(CType(Me.metadataSection, NroIQZ.X04Xc).ContentView, DataGridView)
+                Dim grid As DataGridView = CType(CType(Me.metadataSection, IActivityPageView).ContentView, DataGridView)
                 WindowRedrawLock.bFim7Z(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
@@ -230,7 +230,7 @@ Partial Public Class ExportTaskPage
                 WindowRedrawLock.bFim7Z(IntPtr.Zero)
 
             Case MessageText.cqs()
-                Dim grid As DataGridView = CType(CType(Me.activitySection, NroIQZ.X04Xc).ContentView, DataGridView)
+                Dim grid As DataGridView = CType(CType(Me.activitySection, IActivityPageView).ContentView, DataGridView)
                 WindowRedrawLock.bFim7Z(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
@@ -253,7 +253,7 @@ Partial Public Class ExportTaskPage
                 WindowRedrawLock.bFim7Z(IntPtr.Zero)
 
             Case MessageText.cqt()
-                Dim grid As DataGridView = CType(CType(Me.settingsSection, NroIQZ.X04Xc).ContentView, DataGridView)
+                Dim grid As DataGridView = CType(CType(Me.settingsSection, IActivityPageView).ContentView, DataGridView)
                 WindowRedrawLock.bFim7Z(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
@@ -270,7 +270,7 @@ Partial Public Class ExportTaskPage
                 WindowRedrawLock.bFim7Z(IntPtr.Zero)
 
             Case MessageText.cqv()
-                Dim grid As DataGridView = CType(CType(Me.sourceSection, NroIQZ.X04Xc).ContentView, DataGridView)
+                Dim grid As DataGridView = CType(CType(Me.sourceSection, IActivityPageView).ContentView, DataGridView)
                 WindowRedrawLock.bFim7Z(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
@@ -289,7 +289,7 @@ Partial Public Class ExportTaskPage
                 WindowRedrawLock.bFim7Z(IntPtr.Zero)
 
             Case MessageText.cae()
-                Dim browser As WebBrowser = CType(CType(Me.reportSection, NroIQZ.X04Xc).ContentView, WebBrowser)
+                Dim browser As WebBrowser = CType(CType(Me.reportSection, IActivityPageView).ContentView, WebBrowser)
                 ' Clears the report page before LoadReport writes it.
                 browser.DocumentText = ""
 
@@ -306,29 +306,29 @@ Partial Public Class ExportTaskPage
 
         Select Case pageViewName
             Case MessageText.cqo()
-                Dim statisticsWriter As New GridRowWriter(Me, CType(CType(Me.statisticsSection, NroIQZ.X04Xc).ContentView, DataGridView), MessageText.cqp())
+                Dim statisticsWriter As New GridRowWriter(Me, CType(CType(Me.statisticsSection, IActivityPageView).ContentView, DataGridView), MessageText.cqp())
                 LoadStatistics(statisticsWriter)
 
             Case MessageText.cqq()
-                Dim detailsWriter As New GridRowWriter(Me, CType(CType(Me.detailsSection, NroIQZ.X04Xc).ContentView, DataGridView), MessageText.cqr())
+                Dim detailsWriter As New GridRowWriter(Me, CType(CType(Me.detailsSection, IActivityPageView).ContentView, DataGridView), MessageText.cqr())
                 LoadExportDetails(detailsWriter)
 
             Case MessageText.cqs()
-                Dim activityWriter As New GridRowWriter(Me, CType(CType(Me.activitySection, NroIQZ.X04Xc).ContentView, DataGridView), MessageText.cll())
+                Dim activityWriter As New GridRowWriter(Me, CType(CType(Me.activitySection, IActivityPageView).ContentView, DataGridView), MessageText.cll())
                 ' The activity log takes errors, warnings, ignored, success in that order.
                 LoadActivityLog(activityWriter, activityErrorButton.Checked, activityWarningButton.Checked, activityIgnoredButton.Checked, activitySuccessButton.Checked)
 
             Case MessageText.cqt()
-                Dim settingsWriter As New GridRowWriter(Me, CType(CType(Me.settingsSection, NroIQZ.X04Xc).ContentView, DataGridView), MessageText.cqu())
+                Dim settingsWriter As New GridRowWriter(Me, CType(CType(Me.settingsSection, IActivityPageView).ContentView, DataGridView), MessageText.cqu())
                 LoadLibrarySettings(settingsWriter)
 
             Case MessageText.cji()
-                Dim metadataWriter As New GridRowWriter(Me, CType(CType(Me.metadataSection, NroIQZ.X04Xc).ContentView, DataGridView), MessageText.clk())
+                Dim metadataWriter As New GridRowWriter(Me, CType(CType(Me.metadataSection, IActivityPageView).ContentView, DataGridView), MessageText.clk())
                 ' The metadata log takes warnings before errors.
                 LoadMetadataLog(metadataWriter, metadataWarningButton.Checked, metadataErrorButton.Checked)
 
             Case MessageText.cqv()
-                Dim sourceWriter As New GridRowWriter(Me, CType(CType(Me.sourceSection, NroIQZ.X04Xc).ContentView, DataGridView), MessageText.cqw())
+                Dim sourceWriter As New GridRowWriter(Me, CType(CType(Me.sourceSection, IActivityPageView).ContentView, DataGridView), MessageText.cqw())
                 LoadSourceLog(sourceWriter)
 
             Case MessageText.cae()
@@ -367,7 +367,7 @@ Partial Public Class ExportTaskPage
         ' Progress is reported at 0 and 100 around the report load, with no steps in between.
         __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cqn(), 0)
 
-        Dim report As New TaskReportPage(TaskName, TaskType, CType(CType(reportSection, NroIQZ.X04Xc).ContentView, WebBrowser), ActivityLogPath & MessageText.cku())
+        Dim report As New TaskReportPage(TaskName, TaskType, CType(CType(reportSection, IActivityPageView).ContentView, WebBrowser), ActivityLogPath & MessageText.cku())
         report.Load()
 
         __nc85635f5759c4e625c611b73.__na8681e1addc28b345904a4d2(MessageText.cqn(), 100)
@@ -382,7 +382,7 @@ Partial Public Class ExportTaskPage
         Dim browser As WebBrowser = Nothing
         Dim resourceStream As IO.Stream = Nothing
         Try
-            browser = CType(CType(helpSection, NroIQZ.X04Xc).ContentView, WebBrowser)
+            browser = CType(CType(helpSection, IActivityPageView).ContentView, WebBrowser)
             resourceStream = Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(MessageText.cqk())
             If resourceStream IsNot Nothing Then
                 browser.DocumentStream = resourceStream
@@ -1469,7 +1469,7 @@ Partial Public Class ExportTaskPage
 
         Try
 
-            Dim grid As DataGridView = CType(CType(activitySection, NroIQZ.X04Xc).ContentView, DataGridView)
+            Dim grid As DataGridView = CType(CType(activitySection, IActivityPageView).ContentView, DataGridView)
             If TaskType <> MessageText.ekk() And TaskType <> MessageText.clm() Then
 
                 Dim showFirst As Boolean = activityFilter.SelectedIndex = 0
@@ -1499,7 +1499,7 @@ Partial Public Class ExportTaskPage
 
         Try
 
-            Dim grid As DataGridView = CType(CType(metadataSection, NroIQZ.X04Xc).ContentView, DataGridView)
+            Dim grid As DataGridView = CType(CType(metadataSection, IActivityPageView).ContentView, DataGridView)
             If TaskType <> MessageText.ekk() And TaskType <> MessageText.clm() Then
 
                 Dim showFirst As Boolean = metadataFilter.SelectedIndex = 0
@@ -1528,7 +1528,7 @@ Partial Public Class ExportTaskPage
     ''' Each toggle re-runs the whole activity query, including all the counts.
     ''' </summary>
     Private Sub OnActivityOptionChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim writer As New GridRowWriter(Me, CType(CType(activitySection, NroIQZ.X04Xc).ContentView, DataGridView), MessageText.cll())
+        Dim writer As New GridRowWriter(Me, CType(CType(activitySection, IActivityPageView).ContentView, DataGridView), MessageText.cll())
         LoadActivityLog(writer, activityErrorButton.Checked, activityWarningButton.Checked, activityIgnoredButton.Checked, activitySuccessButton.Checked)
     End Sub
 
@@ -1536,7 +1536,7 @@ Partial Public Class ExportTaskPage
     ''' Passes warnings before errors, the parameter order of LoadMetadataLog.
     ''' </summary>
     Private Sub OnMetadataOptionChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim writer As New GridRowWriter(Me, CType(CType(metadataSection, NroIQZ.X04Xc).ContentView, DataGridView), MessageText.clk())
+        Dim writer As New GridRowWriter(Me, CType(CType(metadataSection, IActivityPageView).ContentView, DataGridView), MessageText.clk())
         LoadMetadataLog(writer, metadataWarningButton.Checked, metadataErrorButton.Checked)
     End Sub
 
@@ -1685,7 +1685,7 @@ Partial Public Class ExportTaskPage
                 dialog.xphEZZ = True
                 ' The owner window comes from a late-bound CallByName that reads the member named
                 ' ckx() on the section's View.
-                dialog.ShowDialog(CType(CallByName(CType(reportSection, NroIQZ.X04Xc).View, MessageText.ckx(), CallType.Get), IWin32Window))
+                dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
 
             ElseIf e.Url.AbsolutePath = MessageText.cky() OrElse e.Url.AbsolutePath = MessageText.ckz() Then
                 e.Cancel = True
@@ -1699,7 +1699,7 @@ Partial Public Class ExportTaskPage
                 dialog.dtx = True
                 dialog.sACVt = True
                 dialog.xphEZZ = False
-                dialog.ShowDialog(CType(CallByName(CType(reportSection, NroIQZ.X04Xc).View, MessageText.ckx(), CallType.Get), IWin32Window))
+                dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
 
             ElseIf e.Url.AbsolutePath = MessageText.clb() OrElse e.Url.AbsolutePath = MessageText.clc() Then
                 e.Cancel = True
@@ -1716,7 +1716,7 @@ Partial Public Class ExportTaskPage
                     dialog.dtx = True
                     dialog.sACVt = False
                     dialog.xphEZZ = True
-                    dialog.ShowDialog(CType(CallByName(CType(reportSection, NroIQZ.X04Xc).View, MessageText.ckx(), CallType.Get), IWin32Window))
+                    dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
                 Else
                     MessageBox.Show(String.Format(MessageText.cld(), settings.Lookup.MetadataFile), MessageText.cle(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
@@ -1733,7 +1733,7 @@ Partial Public Class ExportTaskPage
                     dialog.dtx = True
                     dialog.sACVt = False
                     dialog.xphEZZ = True
-                    dialog.ShowDialog(CType(CallByName(CType(reportSection, NroIQZ.X04Xc).View, MessageText.ckx(), CallType.Get), IWin32Window))
+                    dialog.ShowDialog(CType(CallByName(CType(reportSection, IActivityPageView).View, MessageText.ckx(), CallType.Get), IWin32Window))
                 Else
                     MessageBox.Show(String.Format(MessageText.cld(), settings.BatchOptions.BatchFileName), MessageText.clh(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
