@@ -1,5 +1,4 @@
 Namespace ActivityDialogs
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MigrationForm
     Inherits System.Windows.Forms.Form
 
@@ -38,7 +37,7 @@ Partial Class MigrationForm
     Friend WithEvents SourceTitlePanel As System.Windows.Forms.Panel
     Friend WithEvents SourcePathTextBox As System.Windows.Forms.TextBox
     Friend WithEvents SourceTitleLabel As System.Windows.Forms.Label
-    Friend WithEvents DestinationTreeView As Global.DestinationTreeView2
+    Friend WithEvents DestinationTreeView As DestinationTreeView2
     Friend WithEvents SourceListItemCountLabel As System.Windows.Forms.Label
     Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn

@@ -6,7 +6,6 @@ Imports TaskWizard
 Imports Contracts
 Imports FileSystemUtilities
 Namespace ActivityDialogs
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class MigrationForm
     Inherits System.Windows.Forms.Form
 
@@ -380,7 +379,7 @@ Partial Public Class MigrationForm
         End Try
 
     End Sub
-    Private Sub SuppressTreeSelection(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSuppressTreeSelection(ByVal sender As Object, ByVal e As System.EventArgs)
         suppressTreeSelection = True
     End Sub
     Private Sub ResumeTreeSelection(ByVal sender As Object, ByVal e As System.EventArgs)

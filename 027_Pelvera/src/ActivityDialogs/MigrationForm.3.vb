@@ -8,7 +8,6 @@ Imports Pelvera.Windows.Application.Logging
 
 
 Namespace ActivityDialogs
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class MigrationForm : Inherits Form : Implements App2.ISourceTreeHost, ILocalizable
 
     Private Sub RenumberItems(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -3,7 +3,6 @@ Imports Pelvera.Windows.Application
 Imports Pelvera.Windows.Application.Logging
 
 Namespace ActivityDialogs
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class MigrationForm
 Inherits System.Windows.Forms.Form
 Implements App2.IUIManager, MappingWizard.ILocalizable
@@ -244,7 +243,7 @@ Implements App2.IUIManager, MappingWizard.ILocalizable
         ' The context carries the node and the form so the warning callbacks can reach both.
         Dim context As New NodeContext()
         context.Node = importNode
-        context.Owner = Me
+        context.OwnerForm = Me
         Dim Stopped As Boolean = False
         ' Stopped starts from enumerateSubFolders and is passed to every loader as its "enumerate
         ' subs" flag.

@@ -9,7 +9,6 @@ Imports DestinationNodes
 Imports MappingWizard
 
 Namespace ActivityDialogs
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class MigrationForm
     Inherits System.Windows.Forms.Form
     Implements ICheckDirtyManager, ILocalizable
@@ -275,7 +274,7 @@ Partial Public Class MigrationForm
                 ' The comparison ignores case. When the path is the selected destination itself,
                 ' no existence lookup is made and the target folder is taken directly.
                 If (String.Compare(path, destPath, True, System.Globalization.CultureInfo.InvariantCulture) <> 0) Then
-                    Dim request As IImportSource
+                    Dim request As ImportModel.IImportSource
                     request = Nothing
 
                     Try
@@ -312,8 +311,8 @@ Partial Public Class MigrationForm
                     Catch ex As Exception
                         Dim reporter As ErrorReporter
                         reporter = New ErrorReporter()
-                        reporter.Caller = Me
-                        reporter.Failure = ex
+                        reporter.OwnerForm = Me
+                        reporter.ReportedException = ex
                         Me.Invoke(New ResultCallback(Of DialogResult)(AddressOf reporter.ShowExceptionMessage))
                         subResult = False
                     End Try

@@ -22,25 +22,25 @@ Partial Public Class MigrationForm
     End Property
     Private taskSettingsField As App2.TaskSettings2
 
-    Public Property FieldsList As Generic.Dictionary(Of String, Global.FieldDefinition) Implements App2.ITaskForm.FieldsList
+    Public Property FieldsList As Generic.Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection) Implements App2.ITaskForm.FieldsList
         Get
             Return fieldsListField
         End Get
-        Set(ByVal value As Generic.Dictionary(Of String, Global.FieldDefinition))
+        Set(ByVal value As Generic.Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection))
             fieldsListField = value
         End Set
     End Property
-    Private fieldsListField As Generic.Dictionary(Of String, Global.FieldDefinition)
+    Private fieldsListField As Generic.Dictionary(Of String, Pelvera.SharePoint.Remoting.SPFieldCollection)
 
-    Public Property Web As Global.ImportResult Implements App2.ITaskForm.Web
+    Public Property Web As ImportResult Implements App2.ITaskForm.Web
         Get
             Return webField
         End Get
-        Set(ByVal value As Global.ImportResult)
+        Set(ByVal value As ImportResult)
             webField = value
         End Set
     End Property
-    Private webField As Global.ImportResult
+    Private webField As ImportResult
 
     ''' <summary>
     ''' Used to get fileicon for specified file type

@@ -37,7 +37,7 @@ Namespace FileSystemUtilities
     End Class
 
     ''' <summary>The folders under a source path of a run (ActivityDialogs' results form).</summary>
-    Public NotInheritable Class DirectoryCounter
+    Partial Public NotInheritable Class DirectoryCounter
 
         Private Sub New()
         End Sub

@@ -73,6 +73,8 @@ Namespace Pelvera.Windows.Application.UI
         IsLongProcess = CreateNewThreadEverytime
         ' 039's mapping templates window (MappingSettingsForm): a new thread for every process.
         OnlyForEveryProcessThread = CreateNewThreadEverytime
+        ' 027's ActivityDialogs/MigrationForm runs each of its processes on a thread of its own.
+        OwnThread = CreateNewThreadEverytime
         ' 039's publish wizard item options page (ItemOptionsPage): a new thread.
         UsingThread = CreateNewThreadEverytime
         ' 039's item selection page (ItemsExportView): a new thread.

@@ -734,6 +734,8 @@ Namespace Pelvera.Windows.Application.Utility
             File = SHARES_VISIBLE
             ' 027's ImportForm lists a server's disk shares so (the visible ones).
             DiskShare = SHARES_VISIBLE
+            ' 027's ActivityDialogs/MigrationForm lists a server's file-system shares so (the visible ones).
+            FileSystem = SHARES_VISIBLE
         End Enum
         ''' <summary>
         ''' This will return list of domains available in the network.
