@@ -78,7 +78,7 @@ Namespace ActivityDialogs
         Private Const NodeTagWarningMessage As String = NameOf(NodeTagWarningMessage)
         Private Const ProcessFailedMessage As String = NameOf(ProcessFailedMessage)
         Private Const ProcessErrorMessage As String = NameOf(ProcessErrorMessage)
-        Private Const ItemSummaryFormat As String = NameOf(ItemSummaryFormat) & " {0} {1} {2}"
+        Private Const ItemSummaryFormat As String = NameOf(ItemSummaryFormat)
 
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             Try

@@ -104,7 +104,7 @@ End Namespace
 Namespace Contracts
 
     Partial Public Interface ITaskSettings
-        ''' <summary>The name of the view (page) the task is being configured in.</summary>
+        ''' <summary>The kind of task being configured, by which the item-selection dialog chooses its title and sorting.</summary>
         Function CurrentViewSelected() As String
     End Interface
 
@@ -113,15 +113,12 @@ End Namespace
 Namespace App2
 
     Partial Public Class TaskSettings2
-        Private _currentView As String = String.Empty
 
+        ''' <summary>The task's type (the wizards' views are chosen by it).</summary>
         Public Function CurrentViewSelected() As String Implements Contracts.ITaskSettings.CurrentViewSelected
-            Return _currentView
+            Return TaskType
         End Function
 
-        Public Sub SetCurrentViewSelected(ByVal value As String)
-            _currentView = If(value, String.Empty)
-        End Sub
     End Class
 
 End Namespace
@@ -208,8 +205,7 @@ Namespace ActivityDialogs
         ''' <summary>Adds an item (its source to its destination) with its counts.</summary>
         Public Sub AddItem(ByVal sourcePath As String, ByVal destinationPath As String)
             Dim contentSize As Long
-            _items.Add(Nothing, sourcePath, destinationPath, True, String.Empty, String.Empty,
-                If(IO.Directory.Exists(sourcePath), "Folder", "File"), contentSize, String.Empty, String.Empty)
+            _items.Add(Nothing, sourcePath, destinationPath, False, String.Empty, String.Empty, String.Empty, contentSize, String.Empty, String.Empty)
         End Sub
 
         ''' <summary>Keeps an item's import options (its top-level folder and folder traversal).</summary>
