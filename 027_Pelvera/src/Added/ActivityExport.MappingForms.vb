@@ -1,4 +1,4 @@
-' 027's ActivityExport.MappingForm, compiled in this project (it opens this project's FormulaDialog): the mapping host
+' 027's ActivityExport.MappingForm: the mapping host
 ' it is given (its constructor keeps it; the first commit declares no field for it).
 Namespace ActivityExport
 
@@ -8,7 +8,7 @@ Namespace ActivityExport
 
 End Namespace
 
-' 027's ActivityExport.ColumnMappingForm2, compiled in this project (it opens this project's FormulaDialog): the names
+' 027's ActivityExport.ColumnMappingForm2: the names
 ' its code compares and lists (source types, file properties, user roles) and its Common table (module names for the
 ' error log, a column name), which the first commit holds nowhere: placeholders, their own names.
 Namespace ActivityExport
