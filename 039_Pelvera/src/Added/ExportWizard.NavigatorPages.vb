@@ -1,9 +1,10 @@
 ' Written: the four pages that the publish wizard's navigators create and that no file declares (App\ExportTasks
 ' ExportTaskView.CreateFormView and Ca5pW.vb's WebCopyTaskView/BulkWebTaskView). No page of the first commit stands at
 ' their steps under another name (ExportWizard\CredentialsPage, which no navigator creates, edits the source and the
-' destination sign-in at once, so it is neither Hrmy4Z nor Csh83Z alone; App\Export\Ui SiteCredentialPage and
+' destination sign-in at once, so it is not the site step Hrmy4Z alone; App\Export\Ui SiteCredentialPage and
 ' DestinationSitePage hand their sites to a ReferenceSelection.ExportWizardContext, which these navigators are not: they
-' are IExportTaskHost). The navigators ask only the constructor of
+' are IExportTaskHost; Csh83Z is the batch file step, whose twin Wizards\Views\BatchFileView is a FormView read through
+' ITaskContext). The navigators ask only the constructor of
 ' them (ViewName, SetDirty and the button flags come from usynL.WizardPageBase); their controls are in no file.
 Imports Pelvera.XPlica.Exporting.Model
 
