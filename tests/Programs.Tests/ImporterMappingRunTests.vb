@@ -48,7 +48,7 @@ Public Class ImporterMappingRunTests
         AddHandler dialogTimer.Tick,
             Sub()
                 For Each open As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-                    If open.Visible AndAlso (open.GetType().Namespace = "SharePointConnection" OrElse open.GetType().Namespace = "MappingWizard") Then onDialog(open)
+                    If open.Visible AndAlso (open.GetType().Namespace = "SharePointConnection" OrElse open.GetType().Namespace = "MappingWizard" OrElse open.GetType().Namespace = "ActivityExport") Then onDialog(open)
                 Next
             End Sub
         Dim wizardTimer As New Timer With {.Interval = 200}
@@ -106,7 +106,7 @@ Public Class ImporterMappingRunTests
     ''' Job 6: the mapping page of an edited task lists the permission mapping templates; the one chosen, metadata "no" and
     ''' a maximum file name length are saved with the task. Its Validate button opens the validator on the task's metadata
     ''' file: the file's items are listed, and the file name and the formula column of the chosen column mapping template
-    ''' are offered. Its manage-templates button opens the mapping templates window (MappingWizardForm).
+    ''' are offered. Its manage-templates button opens the mapping templates window (MetadataMappingForm).
     ''' </summary>
     <Fact>
     Public Sub MappingPageSavesTheChosenTemplatesAndValidatesTheTemplatesFormulas()
@@ -141,7 +141,7 @@ Public Class ImporterMappingRunTests
                 Find(Of Button)(page, "btnManageTemplates").PerformClick()
             End Sub,
             Sub(dialog)
-                If dialog.GetType().Name = "MappingWizardForm" Then
+                If dialog.GetType().Name = "MetadataMappingForm" Then
                     templatesWindowShown = True
                     dialog.Close()
                     Return

@@ -9,6 +9,11 @@ namespace Pelvera.DocKIT
         {
             TemplateName = templateName;
         }
+
+        public void SetMapDependents(bool value)
+        {
+            MapDependents = value;
+        }
     }
 }
 
@@ -78,11 +83,6 @@ namespace Pelvera.DocKIT.Controls
         public bool RemoveFromInstanceNames(string templateName, bool userMapping, bool domainMapping)
         {
             return DeleteTemplate(templateName, userMapping, domainMapping);
-        }
-
-        public void SetMapDependents(bool value)
-        {
-            MapDependents = value;
         }
 
         public bool CheckDependents()

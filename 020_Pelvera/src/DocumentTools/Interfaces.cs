@@ -80,7 +80,12 @@ namespace Pelvera.DocKIT.Controls
 {
     public enum AlternatevlaueType { SharePointDefault, Specified, FromMapping,
         // 027's MappingWizardForm names them so.
-        Default = SharePointDefault, Value = Specified, System = FromMapping }
+        Default = SharePointDefault, Value = Specified, System = FromMapping,
+        // 027's ActivityExport/MetadataMappingForm (another version of the mapping wizard) sets and reads its options by
+        // these names; they are saved with the template's metadata settings, so they are values of their own (no alias
+        // changes how another member is written).
+        FullName = 3, UserName = 4, EmailAddress = 5
+    }
     public enum ApproverCommentOptions
     {
         None,
@@ -95,7 +100,11 @@ namespace Pelvera.DocKIT.Controls
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
         // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
         Overwrite,
-        Preserve
+        Preserve,
+        // 027's ActivityExport/MetadataMappingForm (another version of the mapping wizard) sets and reads its options by
+        // these names; they are saved with the template's metadata settings, so they are values of their own (no alias
+        // changes how another member is written).
+        Undefine, EverytimeAddingCommnet, AddPrefix, SpecifyComment, SharePointUser, SelectedItem
     }
     public enum CheckInCommentOptions
     {
@@ -116,7 +125,11 @@ namespace Pelvera.DocKIT.Controls
         // shows the validator for AlternateProperty).
         MappedColumn = AlternateProperty,
         // 022's twin of that validator (CredentialDialogs/ValidationDialog) names it so.
-        CustomValue = MappedColumn
+        CustomValue = MappedColumn,
+        // 027's ActivityExport/MetadataMappingForm (another version of the mapping wizard) sets and reads its options by
+        // these names; they are saved with the template's metadata settings, so they are values of their own (no alias
+        // changes how another member is written).
+        Undefine = 8, EverytimeAddingCommnet = 9, AddPrefix = 10, AddSuffix = 11, UseSourceComment = 12
     }
     
     public enum ContentApprovalStatusOptions
@@ -139,7 +152,11 @@ namespace Pelvera.DocKIT.Controls
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
         // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).
         Overwrite,
-        Preserve
+        Preserve,
+        // 027's ActivityExport/MetadataMappingForm (another version of the mapping wizard) sets and reads its options by
+        // these names; they are saved with the template's metadata settings, so they are values of their own (no alias
+        // changes how another member is written).
+        Undefine, NoStatus, SelectedItem, LookupSetting, ValueInFuture, From_Prefix, From_Suffix
     }
     /// <summary>
     /// Options for choosing a content type for each item.
@@ -154,7 +171,12 @@ namespace Pelvera.DocKIT.Controls
         // page shows the validator for AlternateProperty).
         MappedColumn = AlternateProperty,
         // 022's twin of that validator (CredentialDialogs/ValidationDialog) names it so.
-        CustomValue = MappedColumn }
+        CustomValue = MappedColumn,
+        // 027's ActivityExport/MetadataMappingForm (another version of the mapping wizard) sets and reads its options by
+        // these names; they are saved with the template's metadata settings, so they are values of their own (no alias
+        // changes how another member is written).
+        IgnoreProperty = 7, DoNotUpdate = 8, None = 9, SelectedItem = 10, LookupSetting = 11, ValueInFuture = 12, SharePointUser = 13, InheritFolderParent = 14, ReadFromFile = 15, Caption = 16, Prefix = 17, Suffix = 18, RemovePrefix = 19, RemoveSuffix = 20
+    }
     public enum NameOptions
     {
         UseDefault,
@@ -186,7 +208,11 @@ namespace Pelvera.DocKIT.Controls
         // 027's App/Scheduling/ColumnMappingView (its MetadataNameOptions) names the name's source by the same groups.
         None = UseDefault, MetadataFile = FromMetadata, CustomProperties = FromCustomProperty, CustomFunction = Usefunction,
         // 022's App/FieldMapping/ColumnMappingView names them so: no source, a typed name, a function.
-        DefaultBlank = UseDefault, Custom = Specified, Function = Usefunction
+        DefaultBlank = UseDefault, Custom = Specified, Function = Usefunction,
+        // 027's ActivityExport/MetadataMappingForm (another version of the mapping wizard) sets and reads its options by
+        // these names; they are saved with the template's metadata settings, so they are values of their own (no alias
+        // changes how another member is written).
+        ItemName = 8, ReplaceItemName = 9, Prefix = 10, Suffix = 11, RemovePrefix = 12, VariableCaption = 13, FieldInternalName = 14
     }
 
     /// <summary>
@@ -213,7 +239,11 @@ namespace Pelvera.DocKIT.Controls
         DoNotUpdate = None,
         // 027's page-set mapping page (App/Credentials/ImportMappingPage, its date mapping): the file system's date
         // (the imported item's own), as FileSystem.
-        ImportedOrSystemDate = FileSystem
+        ImportedOrSystemDate = FileSystem,
+        // 027's ActivityExport/MetadataMappingForm (another version of the mapping wizard) sets and reads its options by
+        // these names; they are saved with the template's metadata settings, so they are values of their own (no alias
+        // changes how another member is written).
+        Update_OnCreation = 11, First_Date = 12, Second_Date = 13, Third_Date = 14, So_On = 15, ModifiedDate = 16, LookupSetting = 17, ChosenDate = 18, CurrentSystemDate = 19, InlineText = 20, SPDate = 21, SelectedSystemDate = 22, No_Change = 23, ValueInFuture = 24
     }
     /// <summary>
     /// Numbers are set by hand and do not follow declaration order; new members need unused
@@ -236,7 +266,11 @@ namespace Pelvera.DocKIT.Controls
         Overwrite = 10,
         Preserve = 11,
         // The name of None in 022's other version of the update options page (AllListUpdatingWizard/UpdateOptionsView).
-        DoNotUpdate = None
+        DoNotUpdate = None,
+        // 027's ActivityExport/MetadataMappingForm (another version of the mapping wizard) sets and reads its options by
+        // these names; they are saved with the template's metadata settings, so they are values of their own (no alias
+        // changes how another member is written).
+        Applying_Current_User = 12, First_User = 13, Second_User = 14, So_On = 15, So_Where_as_Today_is_a_Date_Rather_Than_A_Static_Value_ = 16, Use_Active_Directory_Value = 17, SelectedUser = 18, SharePointUser = 19, InheritFolderParent = 20, CurrentFolderItem = 21, LoggedinUser = 22, Lookup_Setting = 23, No_Change = 24, ValueInFuture = 25, AlternateValue = 26, Based_on_Date_Applied = 27, FullNameOfUser = 28
     }
     public enum TextTokenType { None, Open_Bracket, Close_Bracket, Quotes, Comma, Function, DigitValue, Syntax, Value,
         // The names 027's FunctionBuilder checks a formula by (one per-character token each, as FormulaLexer gives them).

@@ -5,6 +5,7 @@ Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.Windows.Application.UI
 Imports AppEnvironmentHost
 Imports SharePointClientHost
+Imports SharePointConnection
 Imports TaskWizard
 
 Namespace ActivityExport

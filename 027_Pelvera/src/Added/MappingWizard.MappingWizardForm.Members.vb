@@ -244,7 +244,7 @@ Namespace Controls2
         Inherits Pelvera.DocKIT.Controls.WizardPages
     End Class
 
-    Public Class CharacterMappingControl
+    Partial Public Class CharacterMappingControl
         Inherits Pelvera.DocKIT.Controls.CharacterMappingControl
 
         Private savedFlag As Boolean

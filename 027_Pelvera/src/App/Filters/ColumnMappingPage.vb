@@ -508,7 +508,7 @@ Friend Class ColumnMappingPage
         Dim strPermission As String = cboPermissionMapping.Text
         Dim strFolderOptions As String = cboFolderOptions.Text
         Dim strFileOptions As String = cboFileOptions.Text
-        With New MappingWizard.MappingWizardForm(True)
+        With New ActivityExport.MetadataMappingForm(True)
             .ShowDialog(Me)
         End With
         processStatusUpdater.StartProcess(Me, UiText.DomainUpdate, Nothing)
