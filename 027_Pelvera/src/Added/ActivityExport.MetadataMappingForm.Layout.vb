@@ -7,6 +7,29 @@ Namespace ActivityExport
 
         Private components As System.ComponentModel.IContainer
 
+        ' The built MappingWizardForm's buttons and links for the same handlers (joined below).
+        Friend WithEvents EditButton As System.Windows.Forms.Button
+        Friend WithEvents ResetAllButton As System.Windows.Forms.Button
+        Friend WithEvents NewButton As System.Windows.Forms.Button
+        Friend WithEvents BrowseSharePointButton As System.Windows.Forms.Button
+        Friend WithEvents BrowseMetadatabutton As System.Windows.Forms.Button
+        Friend WithEvents AddButton As System.Windows.Forms.Button
+        Friend WithEvents btnMapDomain As System.Windows.Forms.Button
+        Friend WithEvents btnMapUsers As System.Windows.Forms.Button
+        Friend WithEvents btnMappermissions As System.Windows.Forms.Button
+        Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+        Friend WithEvents btnDeleteAllDomain As System.Windows.Forms.ToolStripButton
+        Friend WithEvents btnDeleteDomain As System.Windows.Forms.ToolStripButton
+        Friend WithEvents ToolStrip3 As System.Windows.Forms.ToolStrip
+        Friend WithEvents btnRemoveAlluser As System.Windows.Forms.ToolStripButton
+        Friend WithEvents btnDeleteuser As System.Windows.Forms.ToolStripButton
+        Friend WithEvents ToolStrip6 As System.Windows.Forms.ToolStrip
+        Friend WithEvents btnDeleteAllPermission As System.Windows.Forms.ToolStripButton
+        Friend WithEvents btnDeletePermission As System.Windows.Forms.ToolStripButton
+        Friend WithEvents lnkLoadSourcePermissionsFromnetwork As System.Windows.Forms.LinkLabel
+        Friend WithEvents lnkLoadPermissionsFromSP As System.Windows.Forms.LinkLabel
+        Friend WithEvents lnkSPusersFromsite As System.Windows.Forms.LinkLabel
+
         Friend WithEvents WizardPages As Controls2.WizardControl
         Friend WithEvents MigratePage As System.Windows.Forms.TabPage
         Friend WithEvents MappingPage As System.Windows.Forms.TabPage
@@ -121,6 +144,30 @@ Namespace ActivityExport
             Me.RtxtMetadataColumns = New System.Windows.Forms.RichTextBox()
             Me.MappingBrowser = New System.Windows.Forms.WebBrowser()
             Me.ErrorProvider1 = New System.Windows.Forms.ErrorProvider(Me.components)
+            Me.EditButton = New System.Windows.Forms.Button()
+            Me.ResetAllButton = New System.Windows.Forms.Button()
+            Me.NewButton = New System.Windows.Forms.Button()
+            Me.BrowseSharePointButton = New System.Windows.Forms.Button()
+            Me.BrowseMetadatabutton = New System.Windows.Forms.Button()
+            Me.AddButton = New System.Windows.Forms.Button()
+            Me.btnMapDomain = New System.Windows.Forms.Button()
+            Me.btnMapUsers = New System.Windows.Forms.Button()
+            Me.btnMappermissions = New System.Windows.Forms.Button()
+            Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+            Me.btnDeleteAllDomain = New System.Windows.Forms.ToolStripButton()
+            Me.btnDeleteDomain = New System.Windows.Forms.ToolStripButton()
+            Me.ToolStrip3 = New System.Windows.Forms.ToolStrip()
+            Me.btnRemoveAlluser = New System.Windows.Forms.ToolStripButton()
+            Me.btnDeleteuser = New System.Windows.Forms.ToolStripButton()
+            Me.ToolStrip6 = New System.Windows.Forms.ToolStrip()
+            Me.btnDeleteAllPermission = New System.Windows.Forms.ToolStripButton()
+            Me.btnDeletePermission = New System.Windows.Forms.ToolStripButton()
+            Me.lnkLoadSourcePermissionsFromnetwork = New System.Windows.Forms.LinkLabel()
+            Me.lnkLoadPermissionsFromSP = New System.Windows.Forms.LinkLabel()
+            Me.lnkSPusersFromsite = New System.Windows.Forms.LinkLabel()
+            Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnDeleteAllDomain, Me.btnDeleteDomain})
+            Me.ToolStrip3.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnRemoveAlluser, Me.btnDeleteuser})
+            Me.ToolStrip6.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnDeleteAllPermission, Me.btnDeletePermission})
             Me.SuspendLayout()
             Me.TemplateTreeView.Dock = System.Windows.Forms.DockStyle.Left
             Me.TemplateTreeView.Width = 220
@@ -154,14 +201,14 @@ Namespace ActivityExport
             Me.DestinationUsersListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup(), New System.Windows.Forms.ListViewGroup(), New System.Windows.Forms.ListViewGroup()})
             Me.ItemsToMapListView.Dock = System.Windows.Forms.DockStyle.Fill
             Me.MigratePage.Controls.AddRange(New System.Windows.Forms.Control() {Me.TemplateListView, Me.lblTemplateName})
-            Me.MappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsToMapListView, Me.DeleteButton, Me.chkMapDependents})
-            Me.DomainMappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.DomainGridView, Me.DomainMappingDGV, Me.SourceDomainListview, Me.DestinationDomainListView, Me.txtSourceDomain, Me.txtDestinationDomain, Me.lnksourceDomain, Me.lnkDestinationDomain})
-            Me.UserMappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.UserGridView, Me.UserMappingDGV, Me.SourceUsersListView, Me.DestinationUsersListView, Me.txtsourceUser, Me.txtDestinationUser, Me.pnlLoadSource, Me.pnlLoadDestination})
-            Me.PermissionMappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.permissionsGridview, Me.PermissionMappingDGV, Me.SourcePermissionListView, Me.DestinationPermissionListView, Me.txtSourcePermission, Me.txtDestinationPermission, Me.pnlLoadPermission, Me.pnlLoadTargetPermission})
+            Me.MappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.EditButton, Me.ResetAllButton, Me.NewButton, Me.ItemsToMapListView, Me.DeleteButton, Me.chkMapDependents})
+            Me.DomainMappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnMapDomain, Me.ToolStrip1, Me.DomainGridView, Me.DomainMappingDGV, Me.SourceDomainListview, Me.DestinationDomainListView, Me.txtSourceDomain, Me.txtDestinationDomain, Me.lnksourceDomain, Me.lnkDestinationDomain})
+            Me.UserMappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnMapUsers, Me.ToolStrip3, Me.lnkSPusersFromsite, Me.UserGridView, Me.UserMappingDGV, Me.SourceUsersListView, Me.DestinationUsersListView, Me.txtsourceUser, Me.txtDestinationUser, Me.pnlLoadSource, Me.pnlLoadDestination})
+            Me.PermissionMappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnMappermissions, Me.ToolStrip6, Me.lnkLoadSourcePermissionsFromnetwork, Me.lnkLoadPermissionsFromSP, Me.permissionsGridview, Me.PermissionMappingDGV, Me.SourcePermissionListView, Me.DestinationPermissionListView, Me.txtSourcePermission, Me.txtDestinationPermission, Me.pnlLoadPermission, Me.pnlLoadTargetPermission})
             Me.CharacterMappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.CharacterMappingControl1})
-            Me.ColumnMappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.RtxtSharePointColumns, Me.RtxtMetadataColumns})
+            Me.ColumnMappingPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.BrowseSharePointButton, Me.BrowseMetadatabutton, Me.RtxtSharePointColumns, Me.RtxtMetadataColumns})
             Me.MappingToolPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.MappingBrowser})
-            Me.UpgradePage.Controls.AddRange(New System.Windows.Forms.Control() {Me.ProfileList, Me.RemoveButton})
+            Me.UpgradePage.Controls.AddRange(New System.Windows.Forms.Control() {Me.AddButton, Me.ProfileList, Me.RemoveButton})
             Me.WizardPages.Dock = System.Windows.Forms.DockStyle.Fill
             Me.WizardPages.TabPages.Add(Me.MigratePage)
             Me.ClientSize = New System.Drawing.Size(860, 560)
@@ -204,6 +251,24 @@ Namespace ActivityExport
             AddHandler Me.DomainGridView.CellEndEdit, AddressOf Me.OnDomainGridCellChanged
             AddHandler Me.UserGridView.CellEndEdit, AddressOf Me.OnUserGridCellChanged
             AddHandler Me.permissionsGridview.CellEndEdit, AddressOf Me.OnPermissionGridCellChanged
+            AddHandler Me.EditButton.Click, AddressOf Me.OnEditClick
+            AddHandler Me.ResetAllButton.Click, AddressOf Me.OnRefreshClick
+            AddHandler Me.NewButton.Click, AddressOf Me.OnAddItemsClick
+            AddHandler Me.BrowseSharePointButton.Click, AddressOf Me.AddSharePointColumns
+            AddHandler Me.BrowseMetadatabutton.Click, AddressOf Me.AddMetadataColumns
+            AddHandler Me.AddButton.Click, AddressOf Me.AddProfile
+            AddHandler Me.btnMapDomain.Click, AddressOf Me.SaveDomainMapping
+            AddHandler Me.btnDeleteDomain.Click, AddressOf Me.RemoveSelectedDomainRow
+            AddHandler Me.btnDeleteAllDomain.Click, AddressOf Me.ClearDomainRows
+            AddHandler Me.btnMapUsers.Click, AddressOf Me.SaveUserMapping
+            AddHandler Me.btnDeleteuser.Click, AddressOf Me.RemoveSelectedUserRow
+            AddHandler Me.btnRemoveAlluser.Click, AddressOf Me.ClearUserRows
+            AddHandler Me.btnMappermissions.Click, AddressOf Me.SavePermissionMapping
+            AddHandler Me.btnDeletePermission.Click, AddressOf Me.RemoveSelectedPermissionRow
+            AddHandler Me.btnDeleteAllPermission.Click, AddressOf Me.ClearPermissionRows
+            AddHandler Me.lnkLoadSourcePermissionsFromnetwork.LinkClicked, AddressOf Me.OnSourcePermissionLinkClicked
+            AddHandler Me.lnkLoadPermissionsFromSP.LinkClicked, AddressOf Me.OnLoadDestinationPermissionsLinkClicked
+            AddHandler Me.lnkSPusersFromsite.LinkClicked, AddressOf Me.ReloadDestinationUsersLinkClicked
             Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
             Me.ResumeLayout(False)
         End Sub
