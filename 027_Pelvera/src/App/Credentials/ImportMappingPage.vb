@@ -530,7 +530,7 @@ Partial Friend Class ImportMappingPage
 		Dim secondColumn As String = SecondRowComboBox.Text
 		Dim firstColumn As String = FirstRowComboBox.Text
 
-		Dim settingsDialog As New MappingWizard.MappingWizardForm(True)
+		Dim settingsDialog As New ActivityExport.MetadataMappingForm(True)
 		settingsDialog.ShowDialog(Me)
 		loader.Run(Me, Strings2.LoadMappingsTaskName, Nothing)
 		loader.Run(Me, Strings2.LoadListsTaskName, Nothing)
