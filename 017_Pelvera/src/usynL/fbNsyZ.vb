@@ -191,6 +191,12 @@ Namespace usynL
         End Sub
 
         Private Sub updatableObject_ProcessStatusUpdate(ByVal sender As Object, ByVal e As StatusUpdateEventArgs) Handles _updatableObject.ProcessStatusUpdate
+            ' Raised by the task on the worker: the label and bar are set on the dialog's thread (a dialog of an earlier run,
+            ' disposed but still listening, has no handle).
+            If Me.InvokeRequired AndAlso Me.IsHandleCreated Then
+                Me.Invoke(New MethodInvoker(Sub() updatableObject_ProcessStatusUpdate(sender, e)))
+                Return
+            End If
             ' The label is only reassigned when the text changes, so repeated identical messages
             ' do not repaint it.
             If lastStatus <> e.Text Then

@@ -185,6 +185,11 @@ Public Class ExportProgressForm
         ' A VB Static local keeps its value between calls. The title is rewritten only when the
         ' overall percentage changes, starting from 0.
         Static hasBegun As Integer
+        ' Raised on the run's worker: the labels and bars are set on the form's thread.
+        If Me.InvokeRequired Then
+            Me.Invoke(New EventHandler(Of MessageEventArgs)(AddressOf ExportProgress_MessageNotification), sender, e)
+            Return
+        End If
         Try
 
             ' When _sourceRoot contains the marker, the action, source and destination labels keep
@@ -274,6 +279,8 @@ Public Class ExportProgressForm
         Dim NewDirectory As Boolean = False
 
         Try
+            ' Called on the form's worker (StartExecution): the controls are set on the form's thread.
+            Me.Invoke(New MethodInvoker(Sub()
             Me.Refresh()
 
             Me.Text = _taskName & Strings2.StartingTitleSuffix()
@@ -283,6 +290,7 @@ Public Class ExportProgressForm
             OverallProgressBar.Value = 0
             ActionNameLabel.Text = Strings2.PreparingActionText()
             ActionNameLabel.Refresh()
+                                        End Sub))
             ' The folder is removed and recreated so the task starts with an empty one.
             ' Directory.Delete without the recursive flag throws if the folder has contents, and
             ' the method then returns False.
@@ -298,7 +306,7 @@ Public Class ExportProgressForm
 
             NewDirectory = TaskManager.CreateTaskActivityPersistance(_persistenceFolder)
             ' The End button is enabled only after the persistence folder has been set up.
-            EndTaskButton.Enabled = True
+            Me.Invoke(EnableStartBtn, True)
 
 
         Catch ex As Exception
@@ -356,7 +364,8 @@ Public Class ExportProgressForm
             LogManager.GetLogger().WriteToLog(Strings2.ProgressFormLogSource(), Strings2.StartExecutionLogContext(), _resultMessage)
             RecordCompletion(_resultMessage, True)
             TaskManager.CloseTaskActivityPersistance()
-            ExportComplete.Invoke()
+            ' On the form's thread; not waited for, as a cancel's Close waits (Join) for this worker to end.
+            Me.BeginInvoke(ExportComplete)
 
         End Try
 

@@ -214,6 +214,11 @@ Friend Class TemplateSettingsPage
     ''' off in Finally.
     ''' </summary>
     Private Sub processStatusUpdater_LoadProcess(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.LoadProcess
+        ' Raised on the status dialog's worker: the lists are filled on the page's thread.
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(Sub() processStatusUpdater_LoadProcess(sender, e)))
+            Return
+        End If
         Select Case e.ProcessName
             Case Is = ReportStrings.LoadDefaultTemplatesProcess
                 Try

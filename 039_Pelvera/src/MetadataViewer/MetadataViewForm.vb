@@ -77,6 +77,8 @@ Public Class MetadataViewForm
                 columns = mDatatable.Columns.Count
                 d = mDatatable.Rows.Count
 
+                ' This runs on the status dialog's worker: the texts are set on the form's thread.
+                Me.Invoke(New MethodInvoker(Sub()
                 If mDatatable.Columns.Contains(ExportWizard.Strings2.FileSize_ColumnName()) Then
                     ' The constructor text is shown only when the table has the file-size column.
                     SizeLabel.Text = sizeformat
@@ -84,12 +86,13 @@ Public Class MetadataViewForm
                     SizeLabel.Text = ""
                     Me.Text = ExportWizard.Strings2.MetadataReport_Title()
                 End If
+                                            End Sub))
 
                 processStatusUpdater.EnableCancel(True)
                 ' Clears any earlier cancel request so it cannot stop this run.
                 IsCanceled = False
                 ClearDataSourceGrid(MetadataDataGridView)
-                MetadataDataGridView.Columns.Clear()
+                MetadataDataGridView.Invoke(New MethodInvoker(AddressOf MetadataDataGridView.Columns.Clear))
                 If MetadataDataGridView.ColumnCount = 0 Then
                     For Each dc As DataColumn In mDatatable.Columns
                         AddColumn(MetadataDataGridView, dc.ColumnName, dc.Caption)
@@ -99,11 +102,11 @@ Public Class MetadataViewForm
                 ' Unlocks the grid so the new column headers paint, then locks it again for the
                 ' row loop. The Finally block unlocks it on every exit.
                 AppHost.GridHelper.LockWindowUpdate(IntPtr.Zero)
-                MetadataDataGridView.Refresh()
+                MetadataDataGridView.Invoke(New MethodInvoker(AddressOf MetadataDataGridView.Refresh))
                 AppHost.GridHelper.LockWindowUpdate(MetadataDataGridView.Handle)
 
                 processStatusUpdater.ShowStatusInApplicationProgressBar(False)
-                processStatusUpdater.GetStatusBox().Refresh()
+                processStatusUpdater.GetStatusBox().Invoke(New MethodInvoker(AddressOf processStatusUpdater.GetStatusBox().Refresh))
                 Dim j As Integer
                 ' Progress is a percentage of rows added. Row 250 of 1000 gives 25.
                 For i = 0 To d - 1

@@ -42,7 +42,8 @@ Partial Public Class TaskActivityForm
         Dim updatingView As String
 
         'Refresh the form before raising a new event flag.
-        Me.Refresh()
+        ' (Raised on the status dialog's worker: the paint runs on the form's thread.)
+        If Me.InvokeRequired Then Me.Invoke(New MethodInvoker(AddressOf Me.Refresh)) Else Me.Refresh()
 
         ' Reset the page updating flag.
         processStatusUpdater.SetPageUpdatingFlag(False)
@@ -167,7 +168,12 @@ Partial Public Class TaskActivityForm
     Private Sub LoadPageView(ByVal pageView As GridControls.ActivityPage)
         mActiveViewPageName = pageView.PageViewName
         ' Initialize always runs for the page. Load runs only when the task is unlocked.
-        TaskActivityLogger.Initialize(pageView.PageViewName)
+        ' Initialize rebuilds the page's grid: on the form's thread (this runs on the status dialog's worker).
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf TaskActivityLogger.Initialize), pageView.PageViewName)
+        Else
+            TaskActivityLogger.Initialize(pageView.PageViewName)
+        End If
         If CType(ActivityLogFetcher, AppHost.ITaskNavigationState).Unlock Then
             TaskActivityLogger.Load(pageView.PageViewName)
         End If
