@@ -206,6 +206,12 @@ Namespace Pelvera.Windows.Application.UI
         End Sub
 
         Private Sub updatableObject_ProcessStatusUpdate(ByVal sender As Object, ByVal e As ProcessStatusUpdateEventArgs) Handles updatableObject.ProcessStatusUpdate
+            ' Raised by the process on the worker: the label and bar are set on the dialog's thread (a dialog of an
+            ' earlier run, disposed but still listening, has no handle).
+            If Me.InvokeRequired AndAlso Me.IsHandleCreated Then
+                Me.Invoke(New MethodInvoker(Sub() updatableObject_ProcessStatusUpdate(sender, e)))
+                Return
+            End If
             Try
                 ' Skips repainting the label when the text is unchanged.
                 If (previousStatusText <> e.StatusText) Then

@@ -15,7 +15,8 @@ Public Class ActivityLogViewerDialog
     ''' calls exactly.
     ''' </summary>
     Private Sub processStatusUpdater_ProcessStart(ByVal sender As System.Object, ByVal e As Pelvera.Windows.Application.UI.ProcessStartEventArgs) Handles processStatusUpdater.ProcessStart
-        Me.Refresh()
+        ' Raised on the status dialog's worker: the paint runs on the window's thread.
+        If Me.InvokeRequired Then Me.Invoke(New MethodInvoker(AddressOf Me.Refresh)) Else Me.Refresh()
         processStatusUpdater.CanCancel = False
 
         Select Case e.ProcessName
@@ -119,7 +120,12 @@ Public Class ActivityLogViewerDialog
 
     Private Sub LoadTaskActivityPage(ByVal pageView As IActivityPageView)
         _pageViewName = pageView.PageViewName
-        _activityViewer.Initialize(pageView.PageViewName)
+        ' Initialize rebuilds the page's grid: on the window's thread (this runs on the status dialog's worker).
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf _activityViewer.Initialize), pageView.PageViewName)
+        Else
+            _activityViewer.Initialize(pageView.PageViewName)
+        End If
         If _activityController.Unlock Then
             _activityViewer.Load(pageView.PageViewName)
         End If
