@@ -108,6 +108,12 @@ Partial Public Class MigrationProgressForm
         Static lastMigrationPercent As Integer
 
         Try
+            ' Raised on the task's worker: the labels and bars are set on the form's thread.
+            If Me.InvokeRequired Then
+                Me.Invoke(New EventHandler(Of AppSupport.ProgressEventArgs)(AddressOf OnProgressChanged), sender, e)
+                Return
+            End If
+
 
             Me.StatusLabel.Text = CType(IIf(_taskRunner.IsTaskSoftCancelSignaled, StringTable.CancellingText(), _
                 e.Status()), String)
@@ -186,6 +192,10 @@ Partial Public Class MigrationProgressForm
     Private Sub OnCancelStateChanged(ByVal sender As Object, ByVal bEnabled As Boolean) _
         Handles _taskEvents.CancelStateChanged
         Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New AppSupport.EnabledChangedHandler(AddressOf OnCancelStateChanged), sender, bEnabled)
+                Return
+            End If
             Me.StatusLabel.Text = StringTable.CancellingText()
             ' Invoke runs the button change on the form's UI thread.
             Me.Invoke(_setCancelEnabled, New Object() {bEnabled})
@@ -299,7 +309,8 @@ Partial Public Class MigrationProgressForm
         Dim result As Pelvera.DocKIT.RunTaskResult = 0
         Try
 
-            If Me.PrepareTask() Then
+            ' PrepareTask sets the form's controls, so it runs on the form's thread.
+            If CBool(Me.Invoke(New Func(Of Boolean)(AddressOf Me.PrepareTask))) Then
                 result = Me._taskRunner.RunTask(Startup._taskName, Startup._taskAlreadyRunning)
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog( _
                                             Me.Name, _
@@ -344,8 +355,8 @@ Partial Public Class MigrationProgressForm
                 Me._taskRunner.CloseTaskActivityPersistance()
             End If
 
-            ' Delegate Invoke runs OnTaskCompleted synchronously on this worker thread.
-            Me._completionCallback.Invoke()
+            ' OnTaskCompleted closes the forms (Application.Exit), so it runs on the form's thread.
+            Me.Invoke(Me._completionCallback)
 
         End Try
 
