@@ -18,7 +18,8 @@ Public Class TaskActivityForm
     ''' used in CurrentTaskActivityPageChanged and SaveButton_Click, or nothing runs.
     ''' </summary>
     Private Sub processStatusUpdater_ProcessStart(ByVal sender As Object, ByVal e As ProcessStartEventArgs) Handles processStatusUpdater.ProcessStart
-        Me.Refresh()
+        ' (Raised on the status dialog's worker: the paint runs on the form's thread.)
+        If Me.InvokeRequired Then Me.Invoke(New MethodInvoker(AddressOf Me.Refresh)) Else Me.Refresh()
         processStatusUpdater.CanCancel = False
 
         Select Case e.ProcessName
@@ -131,7 +132,12 @@ Public Class TaskActivityForm
 
     Private Sub LoadTaskActivityPage(ByVal taskPage As ActivityPage)
         strLastPageLoaded = taskPage.PageViewName
-        activityViewerSource.Initialize(taskPage.PageViewName)
+        ' Initialize rebuilds the page's grid: on the form's thread (this runs on the status dialog's worker).
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of String)(AddressOf activityViewerSource.Initialize), taskPage.PageViewName)
+        Else
+            activityViewerSource.Initialize(taskPage.PageViewName)
+        End If
         If activityTaskListSource.Unlock Then
             activityViewerSource.Load(taskPage.PageViewName)
         End If
