@@ -77,7 +77,7 @@ Namespace Forms
         ''' Run Task (Tasks › Run Task, the tool bar's Run): the selected task runs in its task runner (TaskRunCommand),
         ''' tracked under the task's name until it exits (HandleProcessExited).
         ''' </summary>
-        Private Sub RunSelectedTask(ByVal sender As Object, ByVal e As EventArgs) Handles RunMenuItem.Click, pasteButton.Click
+        Private Sub RunSelectedTask(ByVal sender As Object, ByVal e As EventArgs) Handles RunMenuItem.Click, pasteButton.Click, editButton.Click
             LoadSelectedTask()
             Dim name As String = TaskName
             If String.IsNullOrEmpty(name) OrElse IsScheduledTask(name) Then Return

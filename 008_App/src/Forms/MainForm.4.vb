@@ -477,12 +477,12 @@ Namespace Forms
 
         End Sub
 
-        Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As EventArgs) Handles refreshButton.Click
             UpdateUsageDisplay()
             LoadTaskList()
         End Sub
 
-        Private Sub OnExitClick(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnExitClick(ByVal sender As Object, ByVal e As EventArgs) Handles ExitToolStripMenuItem1.Click
             OnProcessStatusUpdate(StringTable.ExitingMessage())
             ' After Close, the application exits only when no known rows remain. Otherwise the
             ' status goes back to Ready.

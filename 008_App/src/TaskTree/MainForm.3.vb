@@ -394,7 +394,7 @@ Partial Public Class MainForm
     UpdateUsageDisplay()
   End Sub
 
-  Private Sub OnUsageRefreshed(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub OnUsageRefreshed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshMenuItem.Click
     UpdateUsageDisplay()
     ReloadTaskTree()
   End Sub
@@ -403,7 +403,7 @@ Partial Public Class MainForm
   ''' The form is closed first. The application exits only when no tracked processes remain;
   ''' otherwise a pending message is shown instead.
   ''' </summary>
-  Private Sub OnExitClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub OnExitClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
     OnProcessStatusUpdate(ResourceStrings.ExitStatusMessage())
     Me.Close()
     If activeProcessNames.Count = 0 Then

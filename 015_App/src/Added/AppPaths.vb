@@ -70,8 +70,10 @@ Namespace AppEnvironment
             Return Global.ExportHostModel.PathValidator.IsValid(taskName)
         End Function
 
+        ''' <summary>Whether a folder name mask, its macros taken out by the caller, holds no character that a folder name can't
+        ''' hold; what is left may be empty (a mask of macros only), as the caller checks the mask's emptiness itself.</summary>
         Public Shared Function IsValidFolderName(ByVal folderName As String) As Boolean
-            Return Global.ExportHostModel.PathValidator.IsValid(folderName)
+            Return folderName.IndexOfAny(Path.GetInvalidFileNameChars()) < 0
         End Function
 
         ''' <summary>Whether a file name holds no character that a file name can't hold.</summary>
