@@ -80,6 +80,12 @@ Public Class ItemImportTests
     ''' editor showed and the title of the document.
     ''' </summary>
     Private Function AddDocumentThenClose(ByVal editor As ItemImport.ItemImportForm, ByVal closeButton As Button, ByRef exportFolder As String, ByRef documentTitle As String) As DialogResult
+        Return AddDocumentThenClose(editor, closeButton, exportFolder, documentTitle, Function() editor.ShowDialog())
+    End Function
+
+    ''' <summary>The same visit, the editor opened by the given call (windows open before it stay open).</summary>
+    Private Function AddDocumentThenClose(ByVal editor As ItemImport.ItemImportForm, ByVal closeButton As Button, ByRef exportFolder As String, ByRef documentTitle As String, ByVal open As Func(Of DialogResult)) As DialogResult
+        Dim openBefore As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
         Dim task As TaskSettings = editor.TaskSettings
         Dim rowsBefore As Integer = task.ExportItems.ContentTable.Rows.Count
         Dim failure As Exception = Nothing
@@ -93,12 +99,12 @@ Public Class ItemImportTests
         Dim until As DateTime = DateTime.Now.AddSeconds(60)
         AddHandler user.Tick, Sub()
                                   ' The user waits until the editor is shown, alone (its status dialogs closed), with the site's library.
-                                  If DateTime.Now < until AndAlso (Not shown OrElse Application.OpenForms.Count > 1 OrElse FindNode(editor.SourceTreeView.Nodes, "Contracts") Is Nothing) Then Return
+                                  If DateTime.Now < until AndAlso (Not shown OrElse Application.OpenForms.Count > openBefore.Count + 1 OrElse FindNode(editor.SourceTreeView.Nodes, "Contracts") Is Nothing) Then Return
                                   user.Stop()
                                   Try
                                       editor.SourceTreeView.SelectedNode = FindNode(editor.SourceTreeView.Nodes, "Contracts")
                                       Dim isDocument As Func(Of ListViewItem, Boolean) = Function(i) DirectCast(i.Tag, Pelvera.SharePoint.Remoting.UI.SPTreeNode).AbsoluteUrl = _siteUrl & "/Contracts/budget.txt"
-                                      Assert.True(WaitFor(Function() Application.OpenForms.Count = 1 AndAlso editor.SourceListView.Items.Cast(Of ListViewItem)().Any(isDocument)))
+                                      Assert.True(WaitFor(Function() Application.OpenForms.Count = openBefore.Count + 1 AndAlso editor.SourceListView.Items.Cast(Of ListViewItem)().Any(isDocument)))
                                       Dim document As ListViewItem = editor.SourceListView.Items.Cast(Of ListViewItem)().First(isDocument)
                                       title = document.Text
                                       ' The user clicks into the list (its focus tells the editor to add the list's selection).
@@ -108,7 +114,7 @@ Public Class ItemImportTests
                                       editor.Add_Button.PerformClick()
                                       Assert.Equal(rowsBefore + 1, task.ExportItems.ContentTable.Rows.Count)
                                       ' The grid shows the added row before the user closes the editor.
-                                      Assert.True(WaitFor(Function() Application.OpenForms.Count = 1 AndAlso editor.ItemsToImportGrid.Rows.Count = rowsBefore + 1))
+                                      Assert.True(WaitFor(Function() Application.OpenForms.Count = openBefore.Count + 1 AndAlso editor.ItemsToImportGrid.Rows.Count = rowsBefore + 1))
                                       closeButton.PerformClick()
                                   Catch ex As Exception
                                       failure = ex
@@ -122,7 +128,7 @@ Public Class ItemImportTests
         Dim watchdog As New Timer With {.Interval = 500}
         AddHandler watchdog.Tick, Sub()
                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                          If f IsNot editor AndAlso Not f.GetType().Name.Contains("StatusDialog") Then
+                                          If f IsNot editor AndAlso Not openBefore.Contains(f) AndAlso Not f.GetType().Name.Contains("StatusDialog") Then
                                               unexpected.Add(f.Text)
                                               f.Close()
                                           End If
@@ -134,7 +140,7 @@ Public Class ItemImportTests
         AddHandler Application.ThreadException, onFault
         Dim result As DialogResult
         Try
-            result = editor.ShowDialog()
+            result = open()
             ' The window's queue is emptied (its last paints) before the test goes on.
             Application.DoEvents()
         Finally
@@ -187,6 +193,93 @@ Public Class ItemImportTests
         Assert.Equal(exportFolder, row(2))
         Assert.Equal(documentTitle, row(3))
         Assert.Equal(Data.DataRowState.Unchanged, row.RowState)
+    End Sub
+
+    Private Shared Function Member(ByVal owner As Object, ByVal name As String) As Object
+        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim field As FieldInfo = owner.GetType().GetField(name, flags)
+        Return If(field IsNot Nothing, field.GetValue(owner), owner.GetType().GetProperty(name, flags).GetValue(owner))
+    End Function
+
+    ''' <summary>
+    ''' Job 1 with its items, as a new user makes a list export in 008's windows (New → 015's wizard, ExportTaskView):
+    ''' metadata only, the site (its check begins behind 032's request-parity check: the page as a passed check leaves
+    ''' it, with the connected web), the items step (Add/Edit → the items editor → the library's document → OK), every
+    ''' other step as it opens (the folder step with its own default naming), the task's name, Finish. The saved task
+    ''' carries the site, the engine's items-list mode and its items file with the document.
+    ''' </summary>
+    <Fact>
+    Public Sub NewTaskThroughTheWizardToFinishWithItsItems()
+        Dim taskName As String = "u15-wizard-" & Guid.NewGuid().ToString("N")
+        Dim web As SPWeb = ConnectWeb(_siteUrl)
+        Dim pages As New List(Of String)
+        Dim closedWith As DialogResult = DialogResult.None
+        Dim failure As Exception = Nothing
+        Dim exportFolder As String = Nothing
+        Dim documentTitle As String = Nothing
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim wizard As TaskWizard.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizard.TaskWizardForm)().FirstOrDefault()
+                                       If wizard Is Nothing OrElse Not wizard.Visible OrElse Application.OpenForms.Count > 1 Then Return
+                                       Dim page As Control = TaskWizardSaveTests.PageShownIn(wizard)
+                                       If pages.Count = 0 Then AddHandler wizard.FormClosed, Sub() closedWith = wizard.DialogResult
+                                       If pages.Count > 0 AndAlso pages(pages.Count - 1) = page.GetType().Name OrElse failure IsNot Nothing Then
+                                           ' A page that Next did not leave: the walk ends here.
+                                           timer.Stop()
+                                           wizard.DialogResult = DialogResult.Abort
+                                           Return
+                                       End If
+                                       pages.Add(page.GetType().Name)
+                                       timer.Stop()
+                                       Try
+                                           If TypeOf page Is App.Export.Forms.ExportOptionsPage3 Then
+                                               DirectCast(page, App.Export.Forms.ExportOptionsPage3).ExportMetadataOnlyOption.Checked = True
+                                           ElseIf TypeOf page Is App.Export.Forms.SiteConnectionPage Then
+                                               DirectCast(Member(page, "URLTextBox"), TextBox).Text = _siteUrl
+                                               DirectCast(page, App.Export.Forms.SiteConnectionPage).ProfileList.Text = "TEST\admin"
+                                               DirectCast(Member(page, "PasswordTextBox"), TextBox).Text = "admin-pw"
+                                               DirectCast(Member(page, "URLTextBox"), TextBox).Tag = _siteUrl
+                                               page.GetType().GetField("webContext", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(page, web)
+                                           ElseIf TypeOf page Is App.Export.Forms.ExportItemsPage Then
+                                               Dim itemsPage As App.Export.Forms.ExportItemsPage = DirectCast(page, App.Export.Forms.ExportItemsPage)
+                                               Dim editor As ItemImport.ItemImportForm = DirectCast(Member(page, "taskEditor"), ItemImport.ItemImportForm)
+                                               editor.TaskSettings = DirectCast(itemsPage.Navigator, ActivityReports.ExportNavigator).TaskSettings
+                                               ' The connection the editor's Go button makes (behind the parity check).
+                                               editor.SourceTreeView.SetRequestManager(web.RequestManager)
+                                               Assert.Equal(DialogResult.OK, AddDocumentThenClose(editor, editor.OK_Button, exportFolder, documentTitle,
+                                                   Function()
+                                                       itemsPage.AddEdit_Button.PerformClick()
+                                                       Return editor.DialogResult
+                                                   End Function))
+                                               Assert.Equal(1, DirectCast(Member(page, "ItemsDataGridView"), DataGridView).Rows.Count)
+                                           ElseIf TypeOf page Is App.Export.Forms.ScheduleSettingsPage Then
+                                               DirectCast(page, App.Export.Forms.ScheduleSettingsPage).txtExportTaskName.Text = taskName
+                                           End If
+                                       Catch ex As Exception
+                                           failure = ex
+                                       End Try
+                                       Dim buttonName As String = If(TypeOf page Is App.Export.Forms.ScheduleSettingsPage, App.Strings.StringTable.EncodedText34(), App.Strings.StringTable.DecodeAt25680Len20())
+                                       Dim button As Button = DirectCast(wizard.Controls.Find(buttonName, True)(0), Button)
+                                       wizard.BeginInvoke(New MethodInvoker(Sub() button.PerformClick()))
+                                       timer.Start()
+                                   End Sub
+            timer.Start()
+            App.TaskWizardCommand.Create(String.Empty, String.Empty).ShowWizard()
+        End Using
+        Dim saved As TaskSettings = TaskSettings.CreateInstance(taskName, String.Empty)
+        Try
+            Assert.Null(failure)
+            Assert.True(closedWith = DialogResult.OK, String.Join(" > ", pages))
+            Assert.Equal({"ExportOptionsPage3", "SiteConnectionPage", "ExportItemsPage", "ExportOptionsPage4", "ExportFolderSettingsPage",
+                          "PermissionOptionsPage", "VersionOptionsPage", "MetadataOptionsPage", "ScheduleSettingsPage"}, pages)
+            Assert.Equal(_siteUrl, saved.SourceSite.URL)
+            Assert.Equal(App.Strings.StringTable.ExportTaskViewType(), saved.GetExportMode())
+            ' The items file beside the settings: its header and the document's line (013 ItemSource.WriteCsvFile; the line's
+            ' format is a hidden 013 string, so the values are not shown here).
+            Assert.Equal(2, File.ReadAllLines(saved.GetItemsFilePath()).Length)
+        Finally
+            If Directory.Exists(Path.GetDirectoryName(Pelvera.SPListX.TaskBase.BuildSettingsPath(taskName))) Then Directory.Delete(Path.GetDirectoryName(Pelvera.SPListX.TaskBase.BuildSettingsPath(taskName)), True)
+        End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

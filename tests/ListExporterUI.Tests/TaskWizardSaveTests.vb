@@ -14,7 +14,7 @@ Public Class TaskWizardSaveTests
         App.Startup.Application.CurrentApplication = New App.Startup.Application()
     End Sub
 
-    Private Shared Function PageShownIn(ByVal owner As Control) As Control
+    Friend Shared Function PageShownIn(ByVal owner As Control) As Control
         For Each child As Control In owner.Controls
             If TypeOf child Is usynL.FormView AndAlso child.Visible Then Return child
             Dim inner As Control = PageShownIn(child)
@@ -113,6 +113,9 @@ Public Class TaskWizardSaveTests
         saved.FolderOptions.SearchFolderName = "Search"
         Assert.True(saved.Save())
         Assert.True(saved.FileOptions.ExportPhysicalFile)
+        ' Saved items are read back through OLE DB, which Mono lacks (README): the task is edited as one whose items
+        ' file is not there, and its items step gets its row as the items editor's Add puts it (ItemImportTests).
+        File.Delete(saved.GetItemsFilePath())
         Dim copyPath As String = Pelvera.SPListX.TaskBase.BuildSettingsPath(copyName)
         Try
             ' The window hands the wizard the task's name and type (TaskWizardCommand.Create).
@@ -120,6 +123,9 @@ Public Class TaskWizardSaveTests
             Dim edited As Boolean = WalkToFinish(Sub() App.TaskWizardCommand.Create(taskName, taskType).ShowWizard(),
                                                  Sub(page)
                                                      If pages.Count = 1 Then DirectCast(page, App.Export.Forms.ExportOptionsPage3).ExportMetadataOnlyOption.Checked = True
+                                                     If TypeOf page Is App.Export.Forms.ExportItemsPage Then
+                                                         DirectCast(DirectCast(page, App.Export.Forms.ExportItemsPage).Navigator, ActivityReports.ExportNavigator).TaskSettings.ExportItems.AddRow("1", "budget.txt", "http://127.0.0.1:1/sites/test/Contracts/budget.txt", String.Empty, 0, String.Empty)
+                                                     End If
                                                  End Sub, pages)
             Assert.True(edited, String.Join(" > ", pages))
             Assert.Equal(9, pages.Count)

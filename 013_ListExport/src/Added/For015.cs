@@ -77,5 +77,12 @@ namespace Pelvera.SPListX.Exporting.Model
 
         /// <summary>The kind of workbook the metadata file is written as (its metadata file format).</summary>
         public string WorkbookType() { return Metadata.MetadataFileFormat.ToString(); }
+
+        /// <summary>
+        /// The engine's items-list export mode: the mode in which the task's items table is keyed by item and location
+        /// (ItemSource, which the items editor fills) and saved with the task (Save). 015's list export wizard, whose
+        /// steps hold the items page, makes tasks of this mode (its task type is the task's export mode).
+        /// </summary>
+        public static string ItemsListExportMode() { return ListExport.StringTable.ReadStringAt2820Len8(); }
     }
 }

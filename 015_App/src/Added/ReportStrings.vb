@@ -2633,8 +2633,10 @@ Friend NotInheritable Class ReportStrings
     Friend Shared Function Λ() As String
         Return NameOf(Λ)
     End Function
+    ''' <summary>The items page's own name (its designer sets it as ViewName): the name of the list export navigator's
+    ''' step that shows it (ExportTaskView's third, StringTable.EncodedText19), which its Next/Back look up.</summary>
     Friend Shared Function Њ() As String
-        Return NameOf(Њ)
+        Return Global.App.Strings.StringTable.EncodedText19()
     End Function
     Friend Shared Function Ώ() As String
         Return NameOf(Ώ)

@@ -1918,8 +1918,10 @@ Partial Friend NotInheritable Class StringTable
     Friend Shared Function ExportTaskFormType() As String
         Return NameOf(ExportTaskFormType)
     End Function
+    ''' <summary>The list export navigator's task type (ExportTaskView, with the items step): the task's export mode,
+    ''' the engine's items-list mode (a value read under another name, not a hidden text).</summary>
     Friend Shared Function ExportTaskViewType() As String
-        Return NameOf(ExportTaskViewType)
+        Return Pelvera.SPListX.Exporting.Model.TaskSettings.ItemsListExportMode()
     End Function
     Friend Shared Function ExtraColumn() As String
         Return NameOf(ExtraColumn)
