@@ -255,13 +255,15 @@ Partial Public Class ProgressForm
             LoggerFactory.GetLogger().WriteToLog(StringTable.LogSourceName(), StringTable.RunTaskContext(), AppBootstrap.LastError)
             AppBootstrap.RecordTaskHistory(AppBootstrap.LastError, True)
             converter.CloseTaskActivityPersistance()
-            ' This is a plain delegate call, so CloseTaskRunner runs on the worker thread
-            ' rather than the UI thread.
-            closeWindow.Invoke()
+            ' CloseTaskRunner closes the window (Application.Exit), so it runs on the window's
+            ' thread, once this thread has ended.
+            Me.BeginInvoke(closeWindow)
         End Try
     End Sub
 
     Private Sub CloseTaskRunner()
+        ' The run thread ends right after posting this; closing while it is alive would ask to cancel it.
+        runTaskThread.Join()
         myStopWatch.Stop()
         DetailTextBox.Clear()
         DetailTextBox.Dispose()

@@ -34,7 +34,9 @@ Partial Module Startup
     Friend Function RunMigrator(ByVal arguments() As String) As Boolean
         If arguments.Length = 4 AndAlso String.Equals(arguments(0), "reimport", StringComparison.OrdinalIgnoreCase) Then Return ShowReimportFilter(arguments(1), arguments(2), arguments(3))
         If arguments.Length = 4 AndAlso String.Equals(arguments(0), "activity", StringComparison.OrdinalIgnoreCase) Then Return ShowTaskActivity(arguments(1), arguments(2), arguments(3))
-        If arguments.Length <> 3 Then Return False
+        ' A verb that takes a folder opens nothing without it, as with a missing folder.
+        If arguments.Length <> 3 OrElse String.Equals(arguments(0), "reimport", StringComparison.OrdinalIgnoreCase) OrElse
+            String.Equals(arguments(0), "activity", StringComparison.OrdinalIgnoreCase) Then Return False
         If String.Equals(arguments(0), "publish", StringComparison.OrdinalIgnoreCase) Then Return ShowPublishWizard(arguments(1), arguments(2))
         Return ShowMigratorTaskWizard(arguments(1), arguments(2))
     End Function

@@ -79,6 +79,20 @@ Public Class MigratorActivityViewerStartTests
         Assert.Contains("http://dst/sites/b", sheet.Rows.Cast(Of DataRow)().Select(Function(row) CStr(row(1))))
         ' No run folder, no window.
         Assert.False(ListUpdater.Startup.Run({"activity", "ActivityJob3", "Default", Path.Combine(_folder, "NoRun")}))
+        ' No folder argument, no window either (not the wizard for a new task): a window that opens is closed and noted.
+        Dim opened As Boolean
+        Using guard As New Timer With {.Interval = 500}
+            AddHandler guard.Tick, Sub()
+                                       For Each form As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                           opened = True
+                                           form.DialogResult = DialogResult.Abort
+                                       Next
+                                   End Sub
+            guard.Start()
+            Assert.False(ListUpdater.Startup.Run({"activity", "ActivityJob3", "Default"}))
+            Assert.False(ListUpdater.Startup.Run({"reimport", "ActivityJob3", "Default"}))
+        End Using
+        Assert.False(opened)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -88,4 +88,33 @@ Public Class TaskMonitorRunTests
         ' (TaskDescription) compare the kind with are hidden strings, held as differing placeholders; see README.)
     End Sub
 
+    ' The window runs the task on its run thread and closes itself when the run has ended: Application.Run returns.
+    <Fact>
+    Public Sub ProgressFormClosesWhenTheRunHasEnded()
+        Dim task As TaskSettings = TaskSettings.CreateInstance(TaskName, br.td())
+        task.SourceSite.URL = _host & "/sites/source"
+        task.DestinationSite.URL = _host & "/sites/target"
+        Assert.True(task.Save(True, True, False))
+        ' What AppBootstrap.Main has set once the licence check and the sign-in have passed.
+        App.TaskMonitor.AppBootstrap.TaskName = TaskName
+        App.TaskMonitor.AppBootstrap.LoadTaskSettings()
+        App.TaskMonitor.AppBootstrap.SourceCredentials = _admin
+        App.TaskMonitor.AppBootstrap.DestinationCredentials = _admin
+        App.TaskMonitor.AppBootstrap.StartTime = DateTime.Now
+        App.TaskMonitor.AppBootstrap.OutputFolder = Path.Combine(_root, "history", "run") & Path.DirectorySeparatorChar
+
+        Dim progress As New App.TaskMonitor.ProgressForm()
+        Dim worker As Threading.Thread = CType(GetType(App.TaskMonitor.ProgressForm).GetField("runTaskThread", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(progress), Threading.Thread)
+        Try
+            System.Windows.Forms.Application.Run(progress)
+            System.Windows.Forms.Application.DoEvents()
+        Finally
+            Environment.ExitCode = 0
+        End Try
+
+        Assert.False(worker.IsAlive)
+        Assert.True(progress.IsDisposed)
+        Assert.True(System.IO.File.Exists(Path.Combine(App.TaskMonitor.AppBootstrap.OutputFolder, "TaskRunUpdation", "XamlFile.xml")))
+    End Sub
+
 End Class
