@@ -18,6 +18,8 @@ Public Class BatchTaskJobTests
         Directory.CreateDirectory(_folder)
         Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", _folder)
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", _folder)
+        ' Stored credential profiles (the CredentialManagement stand-in's file) stay in the test's folder too.
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Path.Combine(_folder, "credentials.xml"))
         ' The user's data folder (035 TaskManagerBase.CommonUserDataPath, under the local application data folder), where
         ' the batch file page sets the working directory back after its file dialog: one of this test's own, made as an
         ' installed program has it.
@@ -93,6 +95,10 @@ Public Class BatchTaskJobTests
                                            pages.Add(shownPage().GetType().Name)
                                        End While
                                        wizard.Controls.Find("txtExportTaskName", True)(0).Text = "BatchJob2"
+                                       wizard.Controls.Find("SourceProfileList", True)(0).Text = "TEST\source-admin"
+                                       wizard.Controls.Find("SourcePasswordTextBox", True)(0).Text = "source-pw"
+                                       wizard.Controls.Find("DestinationProfileList", True)(0).Text = "TEST\target-admin"
+                                       wizard.Controls.Find("DestinationPasswordTextBox", True)(0).Text = "target-pw"
                                        messageTimer.Start()
                                        DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
                                        messageTimer.Stop()
@@ -131,10 +137,13 @@ Public Class BatchTaskJobTests
         Dim saved As TaskSettings = TaskSettings.GetTaskLevelSetting("BatchJob2", "BatchTask")
         Assert.Equal("BatchJob2", saved.TaskName)
         Assert.Equal(batchFile, saved.BatchOptions.BatchFileName)
+        Assert.Equal("TEST\source-admin", saved.SourceSite.UserContextName)
+        Assert.Equal("TEST\target-admin", saved.DestinationSite.UserContextName)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Nothing)
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
         Environment.CurrentDirectory = _workingDirectory
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)

@@ -15,6 +15,8 @@ Public Class StartTests
         Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", _folder)
         ' Task settings read their schedule from the scheduler; its jobs stay in the test's folder.
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", _folder)
+        ' Stored credential profiles (the CredentialManagement stand-in's file) too.
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Path.Combine(_folder, "credentials.xml"))
         Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
         writer.ErrorLogPath = Path.GetTempPath()
     End Sub
@@ -31,6 +33,19 @@ Public Class StartTests
                                    Dim wizard As Wizards.LibraryTaskWizard = Application.OpenForms.OfType(Of Wizards.LibraryTaskWizard)().Single()
                                    Try
                                        firstPageShown = TypeOf wizard.Navigator Is Wizards.Navigators.DefaultTaskNavigator AndAlso wizard.Controls.Find("UrlTextBox", True).Length = 2 AndAlso wizard.WizardBaseObject.IsNewTask
+                                       ' Both accounts typed on the credential page; its Save (Next's) keeps them, then stops at the
+                                       ' request-parity check as it connects (README).
+                                       For Each box As TextBox In wizard.Controls.Find("UserNameTextBox", True).OfType(Of TextBox)()
+                                           Dim account As Control = box.Parent
+                                           CType(account.Controls.Find("CurrentUserCheckBox", False)(0), CheckBox).Checked = False
+                                           account.Controls.Find("UrlTextBox", False)(0).Text = "http://127.0.0.1/sites" & account.Text
+                                           box.Text = "TEST\" & account.Text.TrimStart("_"c)
+                                           account.Controls.Find("PasswordTextBox", False)(0).Text = account.Text & "-pw"
+                                       Next
+                                       Try
+                                           CType(wizard.Controls.Find("ContainerPanel", True)(0).Controls.Cast(Of Control)().Single(Function(c) c.Visible), Wizards.Views.CrendentialView).Save()
+                                       Catch ex As Security.Cryptography.CryptographicException
+                                       End Try
                                        ' Leaving the credential page connects both sites through the request-parity check (hidden
                                        ' key values): the test begins behind it, on the task settings page, as the navigator
                                        ' activates it.
@@ -51,10 +66,17 @@ Public Class StartTests
         Dim saved As TaskSettings = TaskSettings.GetTaskLevelSetting("WizardJob1", "Default")
         Assert.Equal("WizardJob1", saved.TaskName)
         Assert.Equal("Default", saved.TaskType)
+        Assert.Equal("TEST\source", saved.SourceSite.UserContextName)
+        Assert.Equal("TEST\destination", saved.DestinationSite.UserContextName)
+        ' What 042's run (018 TaskRunnerCore, a scheduled run) reads for the task's saved account.
+        Dim stored As Net.NetworkCredential = CType(Pelvera.DMS.ProfileManagerBase.GetNetworkCredential(saved.DestinationSite.UserContextName), Net.NetworkCredential)
+        Assert.Equal("destination", stored.UserName)
+        Assert.Equal("_destination-pw", stored.Password)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Nothing)
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
     End Sub
 

@@ -14,6 +14,8 @@ Public Class TaskWizardTests
         Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", _folder)
         ' Task settings read their schedule from the scheduler; its jobs stay in the test's folder.
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", _folder)
+        ' Stored credential profiles (the CredentialManagement stand-in's file) too.
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Path.Combine(_folder, "credentials.xml"))
         Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
         writer.ErrorLogPath = Path.GetTempPath()
     End Sub
@@ -44,8 +46,46 @@ Public Class TaskWizardTests
         Assert.Equal("TEST\source-admin", TaskSettings.CreateInstance("WizardJob2", "Bulk").SourceSite.UserContextName)
     End Sub
 
+    ' Job 2 (batch task): reopened, the task page shows the saved accounts (no stored profile has them) and keeps them.
+    <Fact>
+    Public Sub EditingABatchTaskKeepsItsAccounts()
+        Dim saved As TaskSettings = TaskSettings.CreateInstance("BatchJob3", "BatchTask")
+        For Each site As SiteDetails In {saved.SourceSite, saved.DestinationSite}
+            site.UseCurrentlyLoggedOnUser = False
+            site.UserContextName = If(site Is saved.SourceSite, "TEST\source-admin", "TEST\target-admin")
+        Next
+        Assert.True(saved.Save(True, True, False))
+
+        Dim manager As New TaskWizardManager With {.TaskName = "BatchJob3", .TaskType = "BatchTask", .IsNewTask = False}
+        Dim wizard As New Wizards.LibraryTaskWizard()
+        Try
+            wizard.WizardBaseObject = manager
+            wizard.Show()
+            CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView(Wizards.ViewNames_Vars.BA_TaskSettings)
+            Dim page As Wizards.Views.TaskSettingsBatchView = wizard.Controls.Find("ContainerPanel", True)(0).Controls.OfType(Of Wizards.Views.TaskSettingsBatchView)().Single()
+            Try
+                page.Update()
+            Catch ex As FormatException
+                ' The schedule's start after the accounts (TaskSettingsBatchView.vb:1491, a placeholder format; BatchTaskJobTests).
+            End Try
+            Assert.True(CType(wizard.Navigator, ITaskContext).TaskSettings.Save(True, True, False))
+        Finally
+            Try
+                wizard.Dispose()
+            Catch ex As ArgumentException
+                ' Mono's ComboBox disposal measures its text with a disposed font (as BatchTaskJobTests notes).
+            End Try
+            Application.DoEvents()
+        End Try
+
+        saved = TaskSettings.GetTaskLevelSetting("BatchJob3", "BatchTask")
+        Assert.Equal("TEST\source-admin", saved.SourceSite.UserContextName)
+        Assert.Equal("TEST\target-admin", saved.DestinationSite.UserContextName)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Nothing)
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
     End Sub
 

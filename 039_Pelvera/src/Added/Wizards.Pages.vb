@@ -50,6 +50,13 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
             If withUrl Then site.URL = UrlTextBox.Text.Trim()
             site.UseCurrentlyLoggedOnUser = CurrentUserCheckBox.Checked
             site.UserContextName = If(CurrentUserCheckBox.Checked, Environment.UserDomainName & "\" & Environment.UserName, UserNameTextBox.Text.Trim())
+            ' A typed account is kept as a stored profile with its password (as the task settings pages keep theirs): those
+            ' pages list the stored profiles and keep the one the task names, and a scheduled run reads the account from it.
+            site.SaveCredential = Not CurrentUserCheckBox.Checked AndAlso site.UserContextName.Length > 0
+            If site.SaveCredential Then
+                Pelvera.DMS.ProfileManagerBase.LazyAddProfile(site.UserContextName, PasswordTextBox.Text)
+                Pelvera.DMS.ProfileManagerBase.CommitLazyAdd()
+            End If
         End Sub
 
         ''' <summary>The credentials of the account (the signed-in user's, or the user name's with its password).</summary>

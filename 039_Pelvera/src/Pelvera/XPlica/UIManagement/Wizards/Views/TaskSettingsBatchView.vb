@@ -879,7 +879,7 @@ Partial Public Class TaskSettingsBatchView
                     SourcePasswordTextBox.Text = WindowsTaskPassword
                     SourcePasswordTextBox.Tag = HiddenPasswordValue
                 Else
-                    SourcePasswordTextBox.Text = _taskSettings.SourceSite.UserContextName
+                    SourceProfileList.Text = _taskSettings.SourceSite.UserContextName
                     SourcePasswordTextBox.Focus()
                 End If
             End If
@@ -914,7 +914,7 @@ Partial Public Class TaskSettingsBatchView
                     DestinationPasswordTextBox.Text = WindowsTaskPassword
                     DestinationPasswordTextBox.Tag = HiddenPasswordValue
                 Else
-                    DestinationPasswordTextBox.Text = _taskSettings.DestinationSite.UserContextName
+                    DestinationProfileList.Text = _taskSettings.DestinationSite.UserContextName
                     DestinationPasswordTextBox.Focus()
                 End If
             End If
