@@ -14,7 +14,13 @@ Public Class MigratorActivityViewerStartTests
 
     Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "MigratorUI.Tests", Guid.NewGuid().ToString("N"))
 
+    Private ReadOnly _workingDirectory As String = Environment.CurrentDirectory
+
     Public Sub New()
+        ' Save sets the working directory to the user's data folder (035 TaskManagerBase.CommonUserDataPath): one of this
+        ' test's own, made as an installed program has it.
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(_folder, "user"))
+        Directory.CreateDirectory(Pelvera.XPlica.TaskManagerBase.CommonUserDataPath)
         Dim writer As Pelvera.Windows.Application.Logging.IErrorLogWriter = Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text)
         writer.ErrorLogPath = Path.GetTempPath()
     End Sub
@@ -40,6 +46,8 @@ Public Class MigratorActivityViewerStartTests
         Dim taskName As String = Nothing
         Dim tabs As String() = Nothing
         Dim ticks As Integer = 0
+        Dim saved As String = Nothing
+        Dim dialogTimer As New Timer With {.Interval = 200}
         Using timer As New Timer With {.Interval = 200}
             AddHandler timer.Tick, Sub()
                                        Dim window As Pelvera.XPlica.UIManagement.Dialogs.ActivityLogViewerDialog = Application.OpenForms.OfType(Of Pelvera.XPlica.UIManagement.Dialogs.ActivityLogViewerDialog)().FirstOrDefault()
@@ -56,11 +64,20 @@ Public Class MigratorActivityViewerStartTests
                                        Try
                                            taskName = window.txtTaskName.Text
                                            tabs = window.TaskActivityPageContainer.TabPages.Cast(Of TabPage)().Select(Function(page) page.Text).ToArray()
-                                           ' The Save command after its file dialog (Mono's file dialog can't be answered here): the
-                                           ' dialog's save process on the selected page, to the chosen file.
-                                           window.ActivitySaveFileDialog.FileName = workbook
-                                           Dim updater As Object = GetType(Pelvera.XPlica.UIManagement.Dialogs.ActivityLogViewerDialog).GetProperty("processStatusUpdater", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(window)
-                                           CallByName(updater, "StartProcess", CallType.Method, window, "Save", window.TaskActivityPageContainer.SelectedTab.Controls(0))
+                                           ' The Save command: its file dialog (Mono's own dialog form) answered from a timer of its
+                                           ' message loop with the workbook's path, then its Save button.
+                                           Dim dialog As SaveFileDialog = window.ActivitySaveFileDialog
+                                           dialog.InitialDirectory = _folder
+                                           AddHandler dialogTimer.Tick, Sub()
+                                                                            Dim nameBox As ComboBox = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialog), ComboBox)
+                                                                            If nameBox Is Nothing OrElse Not nameBox.Visible Then Return
+                                                                            dialogTimer.Stop()
+                                                                            nameBox.Text = workbook
+                                                                            CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialog), Button).PerformClick()
+                                                                        End Sub
+                                           dialogTimer.Start()
+                                           window.SaveButton.PerformClick()
+                                           saved = dialog.FileName
                                        Finally
                                            window.DialogResult = DialogResult.Cancel
                                        End Try
@@ -68,10 +85,12 @@ Public Class MigratorActivityViewerStartTests
             timer.Start()
             Assert.True(ListUpdater.Startup.Run({"activity", "ActivityJob3", "Default", runFolder}))
         End Using
+        dialogTimer.Dispose()
 
         Assert.Equal("ActivityJob3", taskName)
         Assert.Equal(8, tabs.Length)
         Dim errorMessage As String = Nothing
+        Assert.Equal(workbook, saved)
         Dim sheet As DataTable = OpenXmlManager.GetExtractedMetadataTable(workbook, OpenXmlManager.Getsheets(workbook)(0), errorMessage)
         Dim sources As String() = sheet.Rows.Cast(Of DataRow)().Select(Function(row) CStr(row(0))).ToArray()
         Assert.Contains("http://src/sites/a", sources)
@@ -96,6 +115,8 @@ Public Class MigratorActivityViewerStartTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+        Environment.CurrentDirectory = _workingDirectory
         If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
     End Sub
 
