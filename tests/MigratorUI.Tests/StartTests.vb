@@ -33,8 +33,8 @@ Public Class StartTests
                                    Dim wizard As Wizards.LibraryTaskWizard = Application.OpenForms.OfType(Of Wizards.LibraryTaskWizard)().Single()
                                    Try
                                        firstPageShown = TypeOf wizard.Navigator Is Wizards.Navigators.DefaultTaskNavigator AndAlso wizard.Controls.Find("UrlTextBox", True).Length = 2 AndAlso wizard.WizardBaseObject.IsNewTask
-                                       ' Both accounts typed on the credential page; its Save (Next's) keeps them, then stops at the
-                                       ' request-parity check as it connects (README).
+                                       ' Both accounts typed on the credential page; its Save (Next's) keeps them, then stops as it
+                                       ' makes the request parity for its connections (placeholder key values, README).
                                        For Each box As TextBox In wizard.Controls.Find("UserNameTextBox", True).OfType(Of TextBox)()
                                            Dim account As Control = box.Parent
                                            CType(account.Controls.Find("CurrentUserCheckBox", False)(0), CheckBox).Checked = False
@@ -46,9 +46,7 @@ Public Class StartTests
                                            CType(wizard.Controls.Find("ContainerPanel", True)(0).Controls.Cast(Of Control)().Single(Function(c) c.Visible), Wizards.Views.CrendentialView).Save()
                                        Catch ex As Security.Cryptography.CryptographicException
                                        End Try
-                                       ' Leaving the credential page connects both sites through the request-parity check (hidden
-                                       ' key values): the test begins behind it, on the task settings page, as the navigator
-                                       ' activates it.
+                                       ' The test begins behind that stop, on the task settings page, as the navigator activates it.
                                        CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView("TaskSettingsViewName")
                                        wizard.Controls.Find("txtExportTaskName", True)(0).Text = "WizardJob1"
                                        DirectCast(wizard.Controls.Find("FinishButton", True)(0), Button).PerformClick()
