@@ -276,6 +276,13 @@ Public Class FoundationTests
         Return New Control() {parent}.Concat(parent.Controls.Cast(Of Control)().SelectMany(Function(c) AllControls(c)))
     End Function
 
+    <Fact>
+    Public Sub QuotingKeepsTheValueAndDoublesItsOwnQuotes()
+        ' A filter or a delimited log cell built through the project's format resources keeps its value.
+        Assert.Equal("'O''Neil'", Pelvera.Windows.Application.Text.StringFormat.Quotes("O'Neil"))
+        Assert.Equal("""say """"hi""""""", Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes("say ""hi"""))
+    End Sub
+
 #End Region
 
 End Class

@@ -184,7 +184,7 @@ namespace Pelvera.Dockit.Importing.Properties
         public const string MandatoryColumnException = nameof(MandatoryColumnException);
         public const string MasterMetadataOtherException = nameof(MasterMetadataOtherException);
         public const string UpdateChoiceField = nameof(UpdateChoiceField);
-        public const string VirtualVideoXMLBody = nameof(VirtualVideoXMLBody);
+        public const string VirtualVideoXMLBody = nameof(VirtualVideoXMLBody) + " {0} {1}";
         public const string XPlicaProductName = nameof(XPlicaProductName);
     }
 }

@@ -35,7 +35,7 @@ Namespace App.Resources
         Public ReadOnly Property ValidationCaption As String = NameOf(ValidationCaption)
         Public ReadOnly Property ValidationError As String = NameOf(ValidationError)
         Public ReadOnly Property VersionFileMaskError As String = NameOf(VersionFileMaskError)
-        Public ReadOnly Property VersionFileSystemError As String = NameOf(VersionFileSystemError)
+        Public ReadOnly Property VersionFileSystemError As String = NameOf(VersionFileSystemError) & " {0}"
         Public ReadOnly Property VersionFolderMaskError As String = NameOf(VersionFolderMaskError)
         Public ReadOnly Property VersionFolderMaskFileSystemError As String = NameOf(VersionFolderMaskFileSystemError)
         Public ReadOnly Property VersionRangeErrorMsg As String = NameOf(VersionRangeErrorMsg)

@@ -770,7 +770,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public const string ERROR_ENUMERATING_CONTENTS = nameof(ERROR_ENUMERATING_CONTENTS);
         public const string ERROR_ENUMERATING_ITEMS = nameof(ERROR_ENUMERATING_ITEMS);
         public const string ERROR_EXPORT_STARTUP = nameof(ERROR_EXPORT_STARTUP);
-        public const string ERROR_METADATA_SYSTEM = nameof(ERROR_METADATA_SYSTEM);
+        public const string ERROR_METADATA_SYSTEM = nameof(ERROR_METADATA_SYSTEM) + " {0} {1}";
         public const string ERROR_METADATA_SYSTEM_FIELD = nameof(ERROR_METADATA_SYSTEM_FIELD);
         public const string ERROR_NEW_AUDIENCES_VALIDATE = nameof(ERROR_NEW_AUDIENCES_VALIDATE);
         public const string ERROR_OLD_AUDIENCES_VALIDATE = nameof(ERROR_OLD_AUDIENCES_VALIDATE);
@@ -1218,11 +1218,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     {
         internal static class Resources
         {
-            public const string ERROR_IN_REPLACE_LIST_IDS_WEB_PART_FOR_WORKFLOWS = nameof(ERROR_IN_REPLACE_LIST_IDS_WEB_PART_FOR_WORKFLOWS);
-            public const string GET_ALTERNATE_NAME_FAILED = nameof(GET_ALTERNATE_NAME_FAILED);
-            public const string IS_FILE_ALREADY_EXISTS_FAILED = nameof(IS_FILE_ALREADY_EXISTS_FAILED);
-            public const string MERGE_IN_ITEM_FAILED = nameof(MERGE_IN_ITEM_FAILED);
-            public const string WIKIPAGE_LIST_EXPORT_ERROR = nameof(WIKIPAGE_LIST_EXPORT_ERROR);
+            public const string ERROR_IN_REPLACE_LIST_IDS_WEB_PART_FOR_WORKFLOWS = nameof(ERROR_IN_REPLACE_LIST_IDS_WEB_PART_FOR_WORKFLOWS) + " {0} {1} {2}";
+            public const string GET_ALTERNATE_NAME_FAILED = nameof(GET_ALTERNATE_NAME_FAILED) + " {0}";
+            public const string IS_FILE_ALREADY_EXISTS_FAILED = nameof(IS_FILE_ALREADY_EXISTS_FAILED) + " {0}";
+            public const string MERGE_IN_ITEM_FAILED = nameof(MERGE_IN_ITEM_FAILED) + " {0}";
+            public const string WIKIPAGE_LIST_EXPORT_ERROR = nameof(WIKIPAGE_LIST_EXPORT_ERROR) + " {0} {1}";
         }
     }
 

@@ -337,7 +337,7 @@ Namespace My.Resources
 
         Friend Shared ReadOnly Property VssuiCommonVdk() As String
             Get
-                Return NameOf(VssuiCommonVdk)
+                Return NameOf(VssuiCommonVdk) & " {0}"
             End Get
         End Property
 

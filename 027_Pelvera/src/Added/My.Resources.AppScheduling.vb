@@ -29,7 +29,7 @@ Namespace My.Resources
         End Property
         Friend ReadOnly Property ServiceBindingInfoString() As String
             Get
-                Return NameOf(ServiceBindingInfoString)
+                Return NameOf(ServiceBindingInfoString) & " {0}"
             End Get
         End Property
         Friend ReadOnly Property MissingSharePointURL() As String
@@ -79,7 +79,7 @@ Namespace My.Resources
         End Property
         Friend ReadOnly Property ValidationDuration() As String
             Get
-                Return NameOf(ValidationDuration)
+                Return NameOf(ValidationDuration) & " {0} {1} {2}"
             End Get
         End Property
         Friend ReadOnly Property ConvertTypeMirror() As String
@@ -99,7 +99,7 @@ Namespace My.Resources
         End Property
         Friend ReadOnly Property ActivityLogFilePath() As String
             Get
-                Return NameOf(ActivityLogFilePath)
+                Return NameOf(ActivityLogFilePath) & " {0} {1}"
             End Get
         End Property
         Friend ReadOnly Property activity_log_viewer() As String

@@ -66,7 +66,7 @@ Namespace My.Resources
         End Property
         Friend ReadOnly Property INVALIDFILENAME() As String
             Get
-                Return NameOf(INVALIDFILENAME)
+                Return NameOf(INVALIDFILENAME) & " {0}"
             End Get
         End Property
         Friend ReadOnly Property DUPLICATENAME_ERROR() As String

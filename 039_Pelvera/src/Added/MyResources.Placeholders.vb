@@ -44,7 +44,7 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [ActionOption4]() As String
             Get
-            Return NameOf([ActionOption4])
+            Return NameOf([ActionOption4]) & " {0} {1}"
             End Get
         End Property
         Public ReadOnly Property [ActionOption5]() As String
@@ -154,7 +154,7 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [AppendingColumnFormat]() As String
             Get
-            Return NameOf([AppendingColumnFormat])
+            Return NameOf([AppendingColumnFormat]) & " {0}"
             End Get
         End Property
         Public ReadOnly Property [ApplyActionTo]() As String
@@ -369,7 +369,7 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [ColumnRuleString]() As String
             Get
-            Return NameOf([ColumnRuleString])
+            Return NameOf([ColumnRuleString]) & " {0}"
             End Get
         End Property
         Public ReadOnly Property [ColumnTemplate]() As String
@@ -724,7 +724,7 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [ElapsedTimeFormat]() As String
             Get
-            Return NameOf([ElapsedTimeFormat])
+            Return NameOf([ElapsedTimeFormat]) & " {0} {1} {2}"
             End Get
         End Property
         Public ReadOnly Property [ElementColumnName]() As String
@@ -1019,7 +1019,7 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [FirstNVersionOnly]() As String
             Get
-            Return NameOf([FirstNVersionOnly])
+            Return NameOf([FirstNVersionOnly]) & " {0}"
             End Get
         End Property
         Public ReadOnly Property [FolderContent]() As String
@@ -1174,7 +1174,7 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [InvalidName]() As String
             Get
-            Return NameOf([InvalidName])
+            Return NameOf([InvalidName]) & " {0}"
             End Get
         End Property
         Public ReadOnly Property [InvalidPatternPleaseChoose]() As String
@@ -1214,7 +1214,7 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [LastNVersionOnly]() As String
             Get
-            Return NameOf([LastNVersionOnly])
+            Return NameOf([LastNVersionOnly]) & " {0}"
             End Get
         End Property
         Public ReadOnly Property [LatestVersionOnlyLabel]() As String
@@ -2454,7 +2454,7 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [VersionRangeText]() As String
             Get
-            Return NameOf([VersionRangeText])
+            Return NameOf([VersionRangeText]) & " {0} {1}"
             End Get
         End Property
         Public ReadOnly Property [ViewValue]() As String

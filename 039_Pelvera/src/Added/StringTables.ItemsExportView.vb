@@ -26,12 +26,12 @@ Namespace Pelvera.XPlica.UIManagement.Wizards
         Public Const [_FilterGroupId] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.GroupID
         Public Const [_FilterItemId] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.ItemID
         Public Const [_Filters] As String = NameOf([_Filters])
-        Public Const [_Folders] As String = NameOf([_Folders])
+        Public Const [_Folders] As String = NameOf([_Folders]) & " {0} {1}"
         Public Const [_GetAvailableWebTemplates] As String = NameOf([_GetAvailableWebTemplates])
         Public Const [_Ignore] As String = NameOf([_Ignore])
         Public Const [_ItemsAvailable] As String = NameOf([_ItemsAvailable])
         Public Const [_ItemsExportViewName] As String = NameOf([_ItemsExportViewName])
-        Public Const [_Lists] As String = NameOf([_Lists])
+        Public Const [_Lists] As String = NameOf([_Lists]) & " {0} {1} {2}"
         Public Const [_LoadItemsExportView] As String = NameOf([_LoadItemsExportView])
         Public Const [_LoadTemplates] As String = NameOf([_LoadTemplates])
         Public Const [_LoadingTemplates] As String = NameOf([_LoadingTemplates])
@@ -52,9 +52,9 @@ Namespace Pelvera.XPlica.UIManagement.Wizards
         Public Const [_SiteUrlEmpty] As String = NameOf([_SiteUrlEmpty])
         Public Const [_Source] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.SourcePath
         Public Const [_SourceURL] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.AdminCenterURL
-        Public Const [_Subsites] As String = NameOf([_Subsites])
+        Public Const [_Subsites] As String = NameOf([_Subsites]) & " {0}"
         Public Const [_Target] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.DestinationPath
-        Public Const [_TheMetadataFileDoesNotExist] As String = NameOf([_TheMetadataFileDoesNotExist])
+        Public Const [_TheMetadataFileDoesNotExist] As String = NameOf([_TheMetadataFileDoesNotExist]) & " {0}"
         Public Const [_Traversal] As String = NameOf([_Traversal])
         Public Const [_TraversalOption] As String = Pelvera.XPlica.Exporting.XPlicaListManagement15.ExportTable.TraversalOption
         Public Const [_UniquePropertyName] As String = NameOf([_UniquePropertyName])
