@@ -91,8 +91,11 @@ Public Class ImporterRunTests
         End Using
     End Function
 
-    <Fact>
-    Public Sub ImporterRunnerImportsAFolderTreeIntoALibrary()
+    ''' <summary>
+    ''' What MigrationProgressForm does with its importer runner on a saved task whose entry is a folder tree of the share
+    ''' (Reports: summary.txt and 2024/q1.txt): create it, open the activity log in logFolder, run the task.
+    ''' </summary>
+    Private Function ImportReports(ByVal logFolder As String, ByVal reported As List(Of String)) As String
         Dim reports As String = Path.Combine(_root, "share", "Reports")
         Directory.CreateDirectory(Path.Combine(reports, "2024"))
         System.IO.File.WriteAllText(Path.Combine(reports, "summary.txt"), "the summary")
@@ -108,24 +111,52 @@ Public Class ImporterRunTests
             StringResource.SourcePathColumnName & "," & StringResource.DestinationUrlColumnName, _
             """" & reports & """,""" & _siteUrl & "/Shared Documents"""})
 
-        ' What MigrationProgressForm does with its importer runner: create it, open the activity log, run the task.
         Dim runner As New App.Text.MigrationRunners.MigrationTaskRunner(TaskName, TaskTypeValue.DocumentMigration, _
             "TEST\admin", CInt(SPAuthenticationMode.Windows), _admin, False, False, False)
         HandConnection(runner, _siteUrl & "/Shared Documents")
         Dim formRunner As App.Text.AppSupport.ITaskRunner = runner
-        Dim reported As New List(Of String)
         AddHandler formRunner.TaskRunnerEventSource.ProgressChanged, Sub(sender, e) reported.Add(e.Status())
-        Dim logFolder As String = Path.Combine(_root, "run")
         Assert.True(formRunner.CreateTaskActivityPersistance(logFolder))
         Assert.Equal(Pelvera.DocKIT.RunTaskResult.CompletedSuccessfully, formRunner.RunTask(TaskName, False))
+        Return reports
+    End Function
+
+    <Fact>
+    Public Sub ImporterRunnerImportsAFolderTreeIntoALibrary()
+        Dim reported As New List(Of String)
+        Dim logFolder As String = Path.Combine(_root, "run")
+        Dim reports As String = ImportReports(logFolder, reported)
 
         Assert.Equal("the summary", FileText("/sites/importer/Shared Documents/summary.txt"))
         Assert.Equal("first quarter", FileText("/sites/importer/Shared Documents/2024/q1.txt"))
         ' The activity log has a row for the folder and for each file; the run's statistics count the two files.
-        Assert.Equal(4, System.IO.File.ReadAllLines(Path.Combine(logFolder, "TaskActivity.jet")).Length)
+        Dim activity As String() = System.IO.File.ReadAllLines(Path.Combine(logFolder, "TaskActivity.jet"))
+        Assert.Equal(4, activity.Length)
+        ' Each cell keeps its value, quoted: the file's source path stands in its row.
+        Assert.Contains(activity, Function(line) line.Contains("""" & Path.Combine(reports, "summary.txt") & """"))
         Dim library As XElement = XElement.Load(Path.Combine(Pelvera.DMS.TaskManager.TaskHistoryFolderPath, TaskName, "TaskStatus.xml")).Element("Library")
         Assert.Equal("2", CStr(library.Attribute("FilesImported")))
         Assert.NotEmpty(reported)
+    End Sub
+
+    <Fact>
+    Public Sub TheImporterTaskManagerListsTheRunWithItsTotalsOnRefresh()
+        ImportReports(Path.Combine(_root, "run"), New List(Of String))
+
+        Using window As New Tasks.MainForm()
+            Dim handle As IntPtr = window.LogGrid.Handle
+            window.RefreshButton.PerformClick()
+
+            ' The task, and its run: begun before it ended, the files and folders of the share, the two files imported,
+            ' no failure, completed; the row leads the viewer to the run's folder.
+            Assert.Equal(TaskName, CStr(window.TaskGrid.Rows(0).Cells(1).Value))
+            Assert.Equal(1, window.LogGrid.Rows.Count)
+            Dim run As System.Windows.Forms.DataGridViewRow = window.LogGrid.Rows(0)
+            Assert.True(CDate(run.Cells(1).Value) <= CDate(run.Cells(2).Value))
+            Assert.Equal(New String() {"2", "0", Pelvera.DocKIT.RunTaskResult.CompletedSuccessfully.ToString()}, _
+                New String() {CStr(run.Cells("SourceColumn").Value), CStr(run.Cells("ResultColumn").Value), CStr(run.Cells(8).Value)})
+            Assert.Equal(Path.Combine(Pelvera.DMS.TaskManager.TaskHistoryFolderPath, TaskName) & Path.DirectorySeparatorChar, CStr(run.Tag))
+        End Using
     End Sub
 
 End Class

@@ -123,6 +123,18 @@ Public Class SelectItemsDialogTests
             Assert.Equal(library.Url & "/2024", CStr(item(4)))
             Assert.Equal(library.GetID().ToString(), CStr(item(11)))
             Assert.Equal("Shared Documents", CStr(item(12)))
+            ' The items grid shows the picked folder and its destination.
+            Dim grid As DataGridView = Find(Of DataGridView)(dialog, "ItemsToImportGrid")
+            WaitFor(Function() grid.Rows.Count > 0)
+            Assert.Equal(source, CStr(grid.Rows(0).Cells("SourceDataGridViewColumn").Value))
+            Assert.Equal(library.Url & "/2024", CStr(grid.Rows(0).Cells("DestinationDataGridViewColumn").Value))
+
+            ' F5 on the destination tree's web node loads its library again in place of the placeholder.
+            destinationTree.SelectedNode = destinationTree.Nodes(0)
+            destinationTree.Focus()
+            Assert.True(destinationTree.Focused)
+            GetType(Form).GetMethod("OnKeyUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dialog, New Object() {New KeyEventArgs(Keys.F5)})
+            Assert.Equal(New String() {"Shared Documents"}, destinationTree.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(node) node.Text).ToArray())
             dialog.Close()
         End Using
     End Sub

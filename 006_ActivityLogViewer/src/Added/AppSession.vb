@@ -1,6 +1,7 @@
 ' Missing session of the task manager window, written from its callers: where the program keeps its
 ' data (import history, task data, temp and app-data folders) and the shared state of the window.
 Imports System.IO
+Imports System.Xml.Linq
 
 Namespace Core
 
@@ -14,13 +15,38 @@ Namespace Core
             Return _history
         End Function
 
-        ''' <summary>Import history: one row per run, read from the history file in the app-data folder.</summary>
+        ''' <summary>The statistics file that the importer's runner (010 TaskRunner.20) saves in the run's folder.</summary>
+        Private Const RunStatisticsFileName As String = "TaskStatus.xml"
+
+        ''' <summary>
+        ''' Import history: one row per import run that the importer's runner recorded, that is per task folder of the
+        ''' task history folder (GetTaskDataFolder) holding the run's statistics; the columns are named as the window
+        ''' reads them. The folder keeps the task's last run: it begins with the oldest file the run left there and
+        ''' ends when the statistics were saved; the run succeeded when they count no import error.
+        ''' </summary>
         Public Function GetImportHistory() As DataTable
-            Dim file As String = Path.Combine(GetAppDataFolder(), Resources2.DataFileName())
-            If IO.File.Exists(file) Then
-                Dim data As New DataSet()
-                data.ReadXml(file)
-                If data.Tables.Count > 0 Then Return data.Tables(0)
+            _history.Reset()
+            _history.Columns.Add(Resources2.SourceColumnName(), GetType(String))
+            _history.Columns.Add(Resources2.TaskTypeColumn(), GetType(String))
+            _history.Columns.Add(Resources2.FolderNameColumn(), GetType(String))
+            _history.Columns.Add(Resources2.ImportBeginColumn(), GetType(Date))
+            _history.Columns.Add(Resources2.ImportEndColumn(), GetType(Date))
+            _history.Columns.Add(Resources2.ImportSucceededColumn(), GetType(Boolean))
+            _history.Columns.Add(Resources2.ImportStatusColumn(), GetType(String))
+            ' The runs are listed in the order they began.
+            _history.Columns.Add(Resources2.HistorySortOrder(), GetType(Date), "[" & Resources2.ImportBeginColumn() & "]")
+            If Directory.Exists(GetTaskDataFolder()) Then
+                For Each runFolder As String In Directory.GetDirectories(GetTaskDataFolder())
+                    Dim statistics As String = Path.Combine(runFolder, RunStatisticsFileName)
+                    If Not File.Exists(statistics) Then Continue For
+                    Dim importErrors As Integer = 0
+                    Dim process As XElement = XElement.Load(statistics).Element("TaskProcess")
+                    If process IsNot Nothing Then Integer.TryParse(CStr(process.Attribute("ImportErrors")), importErrors)
+                    Dim began As Date = Directory.GetFiles(runFolder).Min(Function(file) IO.File.GetLastWriteTime(file))
+                    Dim name As String = Path.GetFileName(runFolder)
+                    _history.Rows.Add(name, Resources2.PrimaryTaskPrefix(), name, began, IO.File.GetLastWriteTime(statistics), _
+                        importErrors = 0, Pelvera.DocKIT.RunTaskResult.CompletedSuccessfully.ToString())
+                Next
             End If
             Return _history
         End Function
@@ -43,7 +69,7 @@ Namespace Core
         End Function
 
         Public Shared Function GetTaskDataFolder() As String
-            Return Path.Combine(GetAppDataFolder(), Resources2.FolderNameColumn())
+            Return Pelvera.DMS.TaskManager.TaskHistoryFolderPath
         End Function
 
         Public Shared Function GetTempFolder() As String

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Xml.Linq
 Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.Windows.Application.UI
 
@@ -63,8 +64,8 @@ Namespace Tasks
 
         ''' <summary>
         ''' Runs a command of the window: refresh, help and the viewing of the selected log entry
-        ''' are handled here; the other commands belong to the wizards of the importer and show
-        ''' their name in the status bar.
+        ''' are handled here; the other commands belong to the wizards of the importer: their name
+        ''' goes to the window's ProcessStatusUpdate event, which the window itself does not show.
         ''' </summary>
         Public Sub DoAction(ByVal actionName As String, Optional ByVal actionDetails As String = "", Optional ByVal runType As Integer = 0, Optional ByVal IsReImportChangeRequired As Boolean = False) Implements RibbonLibrary.IActions.DoAction
             Try
@@ -83,6 +84,10 @@ Namespace Tasks
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.LogSource(), actionName, ex.Message)
             End Try
+        End Sub
+
+        Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As EventArgs)
+            DoAction(Resources2.RefreshAction(), "", False)
         End Sub
 
         ''' <summary>Status-bar text: the number of runs listed for the task.</summary>
@@ -107,21 +112,24 @@ Namespace Tasks
         End Sub
 
         ''' <summary>
-        ''' Totals of an importer run, from the files that the run left in its data folder: the same
-        ''' four columns as BuildExportSummary.
+        ''' Totals of an importer run, from the statistics that the run saved in its folder (010 TaskStatisticsManager:
+        ''' per library the source's files and folders and what became of them): the same four columns as
+        ''' BuildExportSummary – source files and folders, files imported, items failed, items ignored.
         ''' </summary>
         Private Function BuildFileSummary(ByVal sourceFile As String, ByRef totalCounts As Core.ExportSummary) As String()
-            If Not Directory.Exists(sourceFile) Then
+            Dim statistics As String = Path.Combine(sourceFile, "TaskStatus.xml")
+            If Not File.Exists(statistics) Then
                 Return New String(3) {Resources2.NotAvailableText(), Resources2.NotAvailableText(), Resources2.ZeroCountText(), Resources2.ZeroCountText()}
             End If
-            Dim files As String() = Directory.GetFiles(sourceFile, "*", SearchOption.AllDirectories)
-            Dim folders As Integer = Directory.GetDirectories(sourceFile, "*", SearchOption.AllDirectories).Length
-            Dim size As Double = 0
-            For Each file As String In files
-                size += New FileInfo(file).Length
-            Next
-            totalCounts = New Core.ExportSummary(files.Length, folders, 0, 0, 0, 0, False, 0, 0, size, size, files.Length, folders)
-            Return New String(3) {files.Length.ToString() & Resources2.CountSeparator() & folders.ToString(), files.Length.ToString(), Resources2.ZeroCountText(), Resources2.ZeroCountText()}
+            Dim libraries As List(Of XElement) = XElement.Load(statistics).Elements("Library").ToList()
+            Dim total = Function(counter As String) libraries.Sum(Function(library) If(library.Attribute(counter) Is Nothing, 0, Double.Parse(library.Attribute(counter).Value, Globalization.CultureInfo.InvariantCulture)))
+            Dim files As Integer = CInt(total("TotalFile"))
+            Dim folders As Integer = CInt(total("TotalFolder"))
+            Dim imported As Integer = CInt(total("FilesImported"))
+            Dim failed As Integer = CInt(total("FileErrors") + total("FolderErrors"))
+            Dim ignored As Integer = CInt(total("FilesIgnored") + total("FoldersIgnored"))
+            totalCounts = New Core.ExportSummary(imported, CInt(total("FoldersImported")), ignored, 0, failed, 0, False, 0, 0, total("FilesImportedSize"), total("TotalSize"), files, folders)
+            Return New String(3) {files.ToString() & Resources2.CountSeparator() & folders.ToString(), imported.ToString(), failed.ToString(), ignored.ToString()}
         End Function
 
     End Class

@@ -129,8 +129,8 @@ Namespace Tasks
             ' Handlers of the window's controls.
             AddHandler Me.Load, AddressOf OnFormLoad
             AddHandler Me.Resize, AddressOf OnFormResize
-            AddHandler Me.RefreshButton.Click, AddressOf OnAction01Click
-            AddHandler Me.ExportButton.Click, AddressOf OnAction02Click
+            ' Refresh does what F5 does; no line of the window tells what Export runs, so it is joined to nothing.
+            AddHandler Me.RefreshButton.Click, AddressOf OnRefreshClick
             AddHandler Me.PrintButton.Click, AddressOf OnViewClick
             AddHandler Me.CloseButton.Click, AddressOf OnExitClick
             AddHandler Me.HelpButton.Click, AddressOf OnHelpClick

@@ -397,8 +397,10 @@ Namespace Tasks
         Public Shared Function SourceColumnName() As String
             Return NameOf(SourceColumnName)
         End Function
+        ' The history filter's start: the source column that the task list reads, then the comparison that the
+        ' quoted task name follows.
         Public Shared Function SourceFilterPrefix() As String
-            Return NameOf(SourceFilterPrefix)
+            Return SourceColumnName() & " = "
         End Function
         Public Shared Function SourcePrefixText() As String
             Return NameOf(SourcePrefixText)

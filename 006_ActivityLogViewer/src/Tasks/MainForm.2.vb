@@ -359,7 +359,8 @@ Namespace Tasks
                         ' have at least four entries. Otherwise the row throws, is logged below,
                         ' and is skipped.
                         taskRow.CreateCells(LogGrid, objimgstatus, dtmimportbegin, dtimportend, sDuration, arrFileTenure(0), arrFileTenure(1), arrFileTenure(2), arrFileTenure(3), sStatus, objstopstatus, objrow(Resources2.ImportSucceededColumn()))
-                        taskRow.Tag = Path.Combine(AppSession.GetTaskDataFolder(), objrow(Resources2.FolderNameColumn()).ToString())
+                        ' The viewer appends its file names to the run's folder, which therefore ends in a separator.
+                        taskRow.Tag = Path.Combine(AppSession.GetTaskDataFolder(), objrow(Resources2.FolderNameColumn()).ToString()) & Path.DirectorySeparatorChar
                         index += 1
                         ' The VB / operator divides as Double before CInt rounds to even. For
                         ' example, 3 of 8 rows gives 37.5, which becomes 38. pFileCount is never

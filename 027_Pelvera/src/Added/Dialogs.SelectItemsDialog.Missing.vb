@@ -192,13 +192,20 @@ Namespace Pelvera.Dockit.Repositories.Sharepoint.Management.Views
             If String.IsNullOrEmpty(SiteUrl) Then Return
             Dim root As New SharepointWebModelNode() With {.Text = SiteUrl, .Url = SiteUrl, .Site = SiteUrl,
                 .Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.Web}
+            LoadNodes(root)
+            Nodes.Add(root)
+        End Sub
+
+        ''' <summary>Fills a node with its children: the web node with its libraries, when LoadLists is set.</summary>
+        Public Sub LoadNodes(ByVal node As TreeNode)
+            Dim web As Pelvera.Dockit.UIManagement.Dialogs.SharePointTreeNode = TryCast(node, Pelvera.Dockit.UIManagement.Dialogs.SharePointTreeNode)
+            If web Is Nothing OrElse web.Type <> Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.Web Then Return
             If SitePath IsNot Nothing AndAlso LoadLists Then
                 For Each list As Pelvera.Dockit.RemoteList In SitePath.Lists
-                    root.Nodes.Add(New Pelvera.Dockit.UIManagement.Dialogs.SharePointTreeNode() With {.Text = list.GetTitle(), .Url = list.Url,
+                    node.Nodes.Add(New Pelvera.Dockit.UIManagement.Dialogs.SharePointTreeNode() With {.Text = list.GetTitle(), .Url = list.Url,
                         .ItemID = list.GetID(), .Site = SiteUrl, .Type = Pelvera.SharePoint.Remoting.ROMDefinitionManagement.SecurableObjectType.List})
                 Next
             End If
-            Nodes.Add(root)
         End Sub
 
     End Class
@@ -384,7 +391,10 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                     If SourceTreeView.Focused Then
                         Reload(SourceTreeView.SelectedNode)
                     ElseIf DestinationTreeView.Focused Then
+                        ' The enumeration drops the reloaded node's placeholder and loads source nodes only, as the
+                        ' twin ImportForm's destination tree reloads itself: the tree fills the node again.
                         Reload(DestinationTreeView.SelectedNode)
+                        If DestinationTreeView.SelectedNode IsNot Nothing Then DestinationTreeView.LoadNodes(DestinationTreeView.SelectedNode)
                     End If
                 End If
             Catch ex As Exception
@@ -487,6 +497,18 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
                 Return
             End If
             ItemsToImportGrid.AutoGenerateColumns = False
+            ' The designer binds the columns to another version's names (SourceData, DestinationData …); the task's
+            ' items table (010 ItemsToImport) names its columns after Res, and the twin ImportForm's grid binds to those.
+            SNo.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_ORDER_INDEX
+            ImgColumn.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_ITEM_IMAGE
+            SourceDataGridViewColumn.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_SOURCE_PATH
+            DestinationDataGridViewColumn.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_DESTINATION_PATH
+            CreateRootFolder.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_CREATE_TOP_LEVEL_FOLDER
+            FolderTraversalDataGridViewColumn.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_FOLDER_OPTION
+            Traversal.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_TYPE
+            ContentSize.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_CONTENT_SIZE
+            Files.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_FILES_INFO
+            Folders.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_FOLDERS_INFO
             ItemsToImportGrid.DataSource = m_TaskSettings.ItemsToImport.ContentTable
             EnableNavigationButtons()
         End Sub
@@ -609,7 +631,8 @@ Namespace My.Resources
         Friend ReadOnly filesystemFolderType As String = NameOf(filesystemFolderType)
         Friend ReadOnly itemsText As String = NameOf(itemsText)
         Friend ReadOnly loading As String = NameOf(loading)
-        Friend ReadOnly loadingImageKey As String = NameOf(loadingImageKey)
+        ' The image key of the placeholder child that a reloaded node gets: the one the enumeration takes for a placeholder.
+        Friend ReadOnly loadingImageKey As String = Global.Pelvera.Dockit.UIManagement.Dialogs.bo.uh()
         Friend ReadOnly notAddedItemsMessage As String = NameOf(notAddedItemsMessage)
         Friend ReadOnly objectsidentified As String = NameOf(objectsidentified)
         Friend ReadOnly reloadCommandConfirmationMessage As String = NameOf(reloadCommandConfirmationMessage)
