@@ -156,6 +156,24 @@ Public Class ImporterRunTests
             Assert.Equal(New String() {"2", "0", Pelvera.DocKIT.RunTaskResult.CompletedSuccessfully.ToString()}, _
                 New String() {CStr(run.Cells("SourceColumn").Value), CStr(run.Cells("ResultColumn").Value), CStr(run.Cells(8).Value)})
             Assert.Equal(Path.Combine(Pelvera.DMS.TaskManager.TaskHistoryFolderPath, TaskName) & Path.DirectorySeparatorChar, CStr(run.Tag))
+
+            ' Viewing the run opens the activity-log dialog on it.
+            Dim shownStart As String = Nothing
+            Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       For Each open As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms
+                                           If TypeOf open Is SharePointConnection.ActivityLogDialog AndAlso open.Visible Then
+                                               timer.Stop()
+                                               GetType(System.Windows.Forms.Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(open, New Object() {EventArgs.Empty})
+                                               shownStart = open.Controls.Find("txtStartTime", True)(0).Text
+                                               open.Close()
+                                               Return
+                                           End If
+                                       Next
+                                   End Sub
+            timer.Start()
+            window.DoAction(Tasks.Resources2.Action06())
+            Assert.Equal(CStr(run.Cells(1).Value), shownStart)
         End Using
     End Sub
 

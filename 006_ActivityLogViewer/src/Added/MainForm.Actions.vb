@@ -86,6 +86,17 @@ Namespace Tasks
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Mono's row style takes its font from the row's own style only, not from the grid's: each run's row gets the
+        ''' grid's row font, from which LoadSelectedEntry reads whether the run is unread.
+        ''' </summary>
+        Private Sub OnLogRowsAdded(ByVal sender As Object, ByVal e As DataGridViewRowsAddedEventArgs)
+            For index As Integer = e.RowIndex To e.RowIndex + e.RowCount - 1
+                Dim row As DataGridViewRow = LogGrid.Rows(index)
+                If row.DefaultCellStyle.Font Is Nothing Then row.DefaultCellStyle.Font = LogGrid.RowsDefaultCellStyle.Font
+            Next
+        End Sub
+
         Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As EventArgs)
             DoAction(Resources2.RefreshAction(), "", False)
         End Sub

@@ -146,6 +146,7 @@ Namespace Tasks
             AddHandler Me.TaskGrid.CellMouseEnter, AddressOf OnCellMouseMoveCursor
             AddHandler Me.serachBox.Leave, AddressOf OnEndEditRequested
             AddHandler Me.LogGrid.CellClick, AddressOf OnGridCellClick
+            AddHandler Me.LogGrid.RowsAdded, AddressOf OnLogRowsAdded
             AddHandler Me.LogGrid.SelectionChanged, AddressOf OnGridRowChanged
             AddHandler Me.LogGrid.DoubleClick, AddressOf OnViewClick
             AddHandler Me.LogGrid.KeyDown, AddressOf OnGridKeyDown2
