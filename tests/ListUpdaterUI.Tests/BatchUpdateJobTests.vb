@@ -149,6 +149,37 @@ Public Class BatchUpdateJobTests
 
             Assert.Equal("Done", StatusOf(1))
             Assert.Equal("Closed", StatusOf(2))
+
+            ' The run's results (the start's results verb on the run's activity log folder): the statistics page lists the
+            ' run's list and its counts, and the settings page's source, the run's copy of the task, reads back.
+            Dim runLogFolder As String = Path.Combine(root, "run", "ActivityLogFolder")
+            Dim statistics As String() = Nothing
+            Dim ticks2 As Integer = 0
+            Using timer As New Timer()
+                timer.Interval = 200
+                AddHandler timer.Tick, Sub()
+                                           Dim window As CredentialDialogs.TaskActivityForm = Application.OpenForms.OfType(Of CredentialDialogs.TaskActivityForm)().FirstOrDefault()
+                                           If window Is Nothing OrElse statistics IsNot Nothing Then Return
+                                           ticks2 += 1
+                                           If ticks2 = 1 Then
+                                               GetType(Form).GetMethod("OnActivated", Flags).Invoke(window, New Object() {EventArgs.Empty})
+                                               Return
+                                           End If
+                                           If Application.OpenForms.Cast(Of Form)().Any(Function(open) open.GetType().Name = "ProcessStatusDialog") Then Return
+                                           Dim pages As TabControl = window.TaskActivityPageContainer
+                                           Dim grid As DataGridView = If(pages.TabPages.Count = 0, Nothing, UpdaterJobsTests.AllControls(pages.TabPages(0)).OfType(Of DataGridView)().FirstOrDefault())
+                                           If (grid Is Nothing OrElse grid.Rows.Count = 0) AndAlso ticks2 < 40 Then Return
+                                           statistics = If(grid Is Nothing, New String() {}, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) String.Join("|", row.Cells.Cast(Of DataGridViewCell)().Select(Function(cell) CStr(If(cell.Value, ""))))).ToArray())
+                                           window.DialogResult = DialogResult.Cancel
+                                       End Sub
+                timer.Start()
+                Assert.True(ListUpdater.Startup.Run({TaskName, "LibraryTaskTypeName", "results", runLogFolder}))
+                timer.Stop()
+            End Using
+            Assert.Contains("LCFLibrary|Lists/Contacts", statistics)
+            Assert.Contains("CountFile|2", statistics)
+            Dim runCopy As TaskSettings = TaskSettings.CreateInstance(TaskName, "LibraryTaskTypeName", Path.Combine(runLogFolder, "TaskOptionsFileName"))
+            Assert.Equal(lookupFile, runCopy.BatchOptions.BatchFileName)
         Finally
             ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
             ErrorLog.ActiveErrorLogWriter = Nothing

@@ -266,7 +266,7 @@ Public Class UpdaterJobsTests
         End Try
     End Sub
 
-    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+    Friend Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(child) {child}.Concat(AllControls(child)))
     End Function
 

@@ -23,11 +23,13 @@ namespace Pelvera.DocKIT.AllList.Updating
                 public static string ListItemProcessCountFile => nameof(ListItemProcessCountFile);
                 public static string ListSettingsFile => nameof(ListSettingsFile);
                 public static string Result => nameof(Result);
-                public static string Task => nameof(Task);
+                // The name of a task's settings file (020's TaskBase.GetTaskSettingsFile): the run's copy of the
+                // task keeps it, so that the results viewer reads that copy as a task folder.
+                public static string Task => "Details.XML";
                 // The results viewer (022's UpdateTaskActivityViewer) reads the run's logs under these names: the
-                // details and error logs are the ones the runner writes.
-                public static string ListActivityDetailsFile => BatchUpdatingLog;
-                public static string UpdateActivityErrorsFile => FromClientIDBatchUpdatingErrorLog;
+                // details and error logs are the ones the runner writes (CreateTaskActivityPersistance).
+                public static string ListActivityDetailsFile => PropertyNames.ActivityLogTable;
+                public static string UpdateActivityErrorsFile => PropertyNames.ErrorActivityLogTable;
                 public static string UpdateActivityErrorsLogFile => nameof(UpdateActivityErrorsLogFile);
                 public static string TaskOptionsFileName => nameof(TaskOptionsFileName);
             }

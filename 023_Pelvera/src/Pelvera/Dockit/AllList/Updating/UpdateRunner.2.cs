@@ -162,6 +162,14 @@ namespace Pelvera.DocKIT.AllList.Updating
                 {
                     Directory.CreateDirectory(_activityLogPath);
                 }
+                // The run keeps its copy of the task beside its logs (TaskRunnerCore.17 and .6), where the results
+                // viewer reads the run's settings (FileNames.TaskOptionsFileName); an earlier run's copy in the same
+                // folder is replaced, as its logs are.
+                _backupAppDataFolder = Path.Combine(_activityLogPath, MigrationSettings.Constants.FileNames.TaskOptionsFileName) + Path.DirectorySeparatorChar;
+                if (Directory.Exists(_backupAppDataFolder))
+                {
+                    Directory.Delete(_backupAppDataFolder, true);
+                }
                 _activityLogWriter = new StreamWriter(Path.Combine(_activityLogPath, PropertyNames.ActivityLogTable), false, Encoding.Unicode);
                 _activityLogWriter.WriteLine(CsvLine(ActivityColumns()));
                 _activityLogWriter.Flush();
