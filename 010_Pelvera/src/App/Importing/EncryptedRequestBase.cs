@@ -47,7 +47,7 @@ namespace App.Importing
             // Passes the iteration count and key size constants along with configured values;
             // changing either constant changes the ciphertext produced.
             return Cryptographer.AesEncrypt
-                    (Export.Data.ImportMessages.cot(), Export.Data.ImportMessages.cou(), Export.Data.ImportMessages.cov(), passWrdIntv, Export.Data.ImportMessages.cow(), keySize);
+                    (global::Export.Data.ImportMessages.cot(), global::Export.Data.ImportMessages.cou(), global::Export.Data.ImportMessages.cov(), passWrdIntv, global::Export.Data.ImportMessages.cow(), keySize);
         }
         private static string _sitename = string.Empty;
     }

@@ -20,7 +20,7 @@ namespace App.Importing
         /// The default kind comes from the resource call, not from an empty string, for instances
         /// built with the parameterless constructor.
         /// </summary>
-        string kind = Export.Data.ImportMessages.ϋ();
+        string kind = global::Export.Data.ImportMessages.ϋ();
         /// <summary>
         /// Priority and size stay at -1 until set, which marks them as not supplied; zero is a real
         /// value.

@@ -28,7 +28,7 @@ namespace App.Models
         private MetadataImportSettings sourceSettings;
         private SettingsRow settingsRow;
         private ImportOptions importOptions;
-        private Export.Data.MetadataWriter loader;
+        private global::Export.Data.MetadataWriter loader;
         private a.ConnectionSettings outputSettings;
         private App.Permissions.PermissionSettings permissionSettings;
         private bool isMetadataModified;
@@ -123,7 +123,7 @@ namespace App.Models
         /// <summary>
         /// Gets the loader; it is created on first use.
         /// </summary>
-        public Export.Data.MetadataWriter Loader
+        public global::Export.Data.MetadataWriter Loader
         {
             get
             {
@@ -958,7 +958,7 @@ namespace App.Models
         /// </summary>
         public void InitializeMetadataLoader()
         {
-            loader = new Export.Data.MetadataWriter(base.__n092b58ae8835945738faf618());
+            loader = new global::Export.Data.MetadataWriter(base.__n092b58ae8835945738faf618());
             loader.dhu = base.__n935c461d61014fb1406ceab9();
             loader.dht = this;
             if (!IsPagedRead)

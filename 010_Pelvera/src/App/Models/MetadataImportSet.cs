@@ -20,7 +20,7 @@ namespace App.Models
 	{
 		private string destinationMode;
 		private SourceTable sourceTable;
-		private Export.Data.MetadataWriter job;
+		private global::Export.Data.MetadataWriter job;
 		private SettingsRow targetTable;
 		private ImportOptions settingsTable;
 		private ContentTypeMapping connectionTable;
@@ -68,7 +68,7 @@ namespace App.Models
 		/// Built on first access. Reading Job can therefore start the job through InitializeJob
 		/// unless SkipJobStart stops it.
 		/// </summary>
-		public Export.Data.MetadataWriter Job
+		public global::Export.Data.MetadataWriter Job
 		{
 			get
 			{
@@ -643,7 +643,7 @@ namespace App.Models
 		/// </summary>
 		public void InitializeJob()
 		{
-			this.job = new Export.Data.MetadataWriter(base.__n092b58ae8835945738faf618());
+			this.job = new global::Export.Data.MetadataWriter(base.__n092b58ae8835945738faf618());
 			string text;
 			if ((text = base.__n092b58ae8835945738faf618()) != null)
 			{

@@ -117,6 +117,8 @@ Namespace App.Caching
         Public EntryType As Pelvera.SharePoint.Remoting.EntryType = Pelvera.SharePoint.Remoting.EntryType.Unknown
     End Class
 
+' Repeat of 035's IEHistory (Pelvera/XPlica/IEHistory.cs, the same wininet cache reader), kept out of the build.
+#If False Then
     ''' <summary>
     '''   Cleanup related PInvoke routines. Browser cache of Windows
     '''   Win32Apis example: http://stackoverflow.com/questions/1069103/how-to-get-a-list-of-cached-urls-in-c-sharp
@@ -380,4 +382,5 @@ Namespace App.Caching
             Public HighDateTime As Integer
         End Structure
     End Class
+#End If
 End Namespace
