@@ -308,13 +308,12 @@ Friend Class ListMetadataOrganizer
     ''' <param name="relativeUrl"></param>
     ''' <remarks></remarks>
     Private Sub CollectAllFolderOnly(ByVal relativeUrl As String)
-        ' sorce.Name must be in GUID format, because New Guid throws otherwise. The site URL is
-        ' always the source folder's web, even for nested folders.
-        httpReqMgr.SendRequest(RequestType.CollectFolderContent, New FolderRequest(Me, SourceFolder.ParentWeb.Url, relativeUrl, New Guid(sorce.Name)), False, "")
+        ' The site URL is always the source folder's web, even for nested folders.
+        httpReqMgr.SendRequest(RequestType.CollectFolderContent, New FolderRequest(Me, SourceFolder.ParentWeb.Url, relativeUrl, sorce.ID), False, "")
     End Sub
     Private Sub CollectAllFilesOnly(ByVal relativeUrl As String)
 
-        httpReqMgr.SendRequest(RequestType.CollectFilesOnly, New ItemRequest(Me, SourceFolder.ParentWeb.Url, relativeUrl, New Guid(sorce.Name)), False, "")
+        httpReqMgr.SendRequest(RequestType.CollectFilesOnly, New ItemRequest(Me, SourceFolder.ParentWeb.Url, relativeUrl, sorce.ID), False, "")
 
     End Sub
 
