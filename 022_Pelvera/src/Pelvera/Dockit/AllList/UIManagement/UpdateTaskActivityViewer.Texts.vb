@@ -39,11 +39,11 @@ Namespace Pelvera.Dockit.AllList.UIManagement
         Private Shared ReadOnly Property LibraryFilterPhrase As String = NameOf(LibraryFilterPhrase)
         ' The statistics page reads the run's counts by these columns (023's Schema.ExportProcessResult and
         ' LibrarySettings, as the runner writes them): a filter on the library's name, and the library's name.
-        Private Shared ReadOnly Property LibraryNameFilterPhrase As String = "LibraryName = "
+        Private Shared ReadOnly Property LibraryNameFilterPhrase As String = NameOf(Pelvera.DocKIT.AllList.Updating.Schema.ExportProcessResult.ListProcessStatisticsRow.LibraryName) & " = "
         Private Shared ReadOnly Property ListCaption As String = NameOf(ListCaption)
         Private Shared ReadOnly Property ListItemColumnName As String = NameOf(ListItemColumnName)
         Private Shared ReadOnly Property ListStatisticsSortOrder As String = NameOf(ListStatisticsSortOrder)
-        Private Shared ReadOnly Property NameColumn As String = "Name"
+        Private Shared ReadOnly Property NameColumn As String = NameOf(Pelvera.DocKIT.AllList.Updating.Schema.LibrarySettings.LibraryRow.Name)
         Private Shared ReadOnly Property NameColumnName As String = NameOf(NameColumnName)
         Private Shared ReadOnly Property OrderColumnSuffix As String = NameOf(OrderColumnSuffix)
         Private Shared ReadOnly Property OverwriteItemsCheck As String = NameOf(OverwriteItemsCheck)
