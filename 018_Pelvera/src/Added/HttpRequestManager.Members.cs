@@ -94,6 +94,7 @@ namespace Pelvera.XPlica.Exporting
         public static Csom.ClientContext NewClientContext(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
         public static Csom.ClientContext CreateSharePointClientContext(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
         public static Csom.ClientContext GetCSOMClientContext(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
+        public static Csom.ClientContext GetClientContextObject(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
         public static Csom.ClientContext GetDestinationClientContext(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
         public static Csom.ClientContext GetClientObject(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);
         public static Csom.ClientContext GetSPClientObject(this HttpRequestManager requestManager, string url) => requestManager.CreateClientContext(url);

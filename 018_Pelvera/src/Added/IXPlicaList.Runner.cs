@@ -117,6 +117,12 @@ namespace Pelvera.XPlica.Exporting
         /// </summary>
         public static bool IsMigratableListType(this IXPlicaList list) => list.List.EnableVersioning;
 
+        /// <summary>Whether the list is a document library, and the address of its site collection (.41 opens its client context there).</summary>
+        public static (bool isDocumentLibrary, string spReport) RetrieveDocumentLibraryInfo(this IXPlicaList list) => (list.IsDocumentLibrary(), list.GetSite().GetSharepointUrl());
+        /// <summary>Whether the list has content approval (moderation) on (.41).</summary>
+        public static bool HasModerationAndIsFolder(this IXPlicaList list) => list.HasApprovalFeature();
+        public static bool RetrieveContentApprovalStatus(this IXPlicaList list) => list.IsContentApprovalEnabled();
+
         /// <summary>Whether the list is in its site collection's top web (.36 sets survey users only there).</summary>
         public static bool IsRoot(this IXPlicaList list) => list.IsInRootWeb();
 

@@ -22,6 +22,8 @@ namespace Pelvera.XPlica.Exporting
             public bool IsPercentType => spField.Percentage;
             /// <summary>The name a reference column is addressed by (its internal name).</summary>
             public string ReferenceName => spField.InternalName;
+            /// <summary>The name .41 records a date value's kind under (the internal name its value is set under).</summary>
+            public string Name => spField.InternalName;
             /// <summary>The field's internal name, as the RPC property tables are keyed (.37).</summary>
             public string FieldName => spField.InternalName;
             /// <summary>The id of a taxonomy field's hidden note field (empty when it has none).</summary>

@@ -25,6 +25,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public string LeafName => file.Name;
             public string ServerRelativeUrl => file.Url;
             public string ClientRelativeUrl => file.Url;
+            public string RelativeUrl => file.Url;
             /// <summary>The file's address for the server-service updater (its absolute URL).</summary>
             public string DestinationObjectIntraLink => file.AbsoluteUrl;
             public SPList ParentList => file.ContainingList;

@@ -127,6 +127,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public SPWeb Context() => item.ParentWeb;
             public bool IsLibraryFile() => item.ContainingList.BaseType == (int)SPBaseType.DocumentLibrary;
 
+            // The item's metadata as .41's UpdateSystemData(FileFolderMetadata, bool) fills it before the item's update sends it.
+            /// <summary>The field of the item's list with that internal name; null where the list has none.</summary>
+            public SPField GetField(string internalName) => item.ContainingList != null ? item.ContainingList.Fields[internalName] : null;
+            /// <summary>032's update encodes each value as it sends it, so no quote is escaped in the values held here.</summary>
+            public void EscapeQuote(DateTimeKind kind) { }
+            /// <summary>The locale (LCID) of the item's list, else the program's.</summary>
+            public int GetUiCulture() => item.ContainingList != null && item.ContainingList.Locale > 0 ? item.ContainingList.Locale : System.Globalization.CultureInfo.CurrentUICulture.LCID;
+            public void SetMetaInfo(SPField field, string value) => item.SetMetadataValue(field, value);
+            public void SetMetaInfo(string column, string value) => item.SetMetadataValue(column, value);
+            /// <summary>Whether the item's list has content approval (moderation) on.</summary>
+            public bool HasModerationAndIsFolder() => item.ContainingList != null && item.ContainingList.EnableModeration;
+
             /// <summary>The item's file, for the items of a document library (null when its folder holds no such file).</summary>
             public SPFile File()
             {

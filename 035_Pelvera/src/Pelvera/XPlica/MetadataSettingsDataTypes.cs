@@ -312,6 +312,8 @@ namespace Pelvera.XPlica
         /// Approval status metadata will not be imported.
         /// </summary>
         DoNotImport,
+        // 018's TaskRunnerCore.41 (another version's name): not applicable = not imported.
+        NA = DoNotImport,
         /// <summary>
         /// Approval status metadata will be mapped to an existing SharePoint moderation
         /// status(Pending, approved or, rejected).

@@ -3,7 +3,7 @@ using System.Globalization;
 using Microsoft.SharePoint.Client;
 using Pelvera.DMS;
 using Pelvera.SharePoint.Remoting.DocumentManagement2013;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.XPlica.Exporting.XPlicaDocumentManagement15;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using Pelvera.XPlica.Exporting.XPlicaListManagement15;
