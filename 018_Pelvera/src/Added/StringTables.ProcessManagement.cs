@@ -120,8 +120,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     internal static partial class AttributeValues
     {
         public const string AttributeName_Keywords = nameof(AttributeName_Keywords);
-        public const string AttributeType_TaxonomyFieldType = nameof(AttributeType_TaxonomyFieldType);
-        public const string AttributeType_TaxonomyFieldTypeMulti = nameof(AttributeType_TaxonomyFieldTypeMulti);
+        // The managed metadata column types (TaskRunner.Core.cs switches on a field's type with them): the model's names.
+        public const string AttributeType_TaxonomyFieldType = Constants.MetadataColumn.TaxonomyFieldType;
+        public const string AttributeType_TaxonomyFieldTypeMulti = Constants.MetadataColumn.TaxonomyFieldTypeMulti;
         public const string DataType_ListItem = nameof(DataType_ListItem);
         public const string DataType_User = nameof(DataType_User);
     }

@@ -17,6 +17,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             private TaskRunnerCore _runnerCore;
             private string _itemID;
+
+            /// <summary>TaskRunner.Core.cs's form: the source item's list in place of its web.</summary>
+            public AttachmentExportHandler(TaskRunnerCore c, SPList list, SPListItem f, SPFolder g, IXPlicaList h, string s)
+                : this(c, list.ParentWeb, f, g, h, s)
+            {
+            }
         }
 
         public partial class ContentTypeRequestHandler

@@ -1,7 +1,6 @@
 // Members of the main version's TaskRunnerCore that its partials and request handlers call and that no file of the first
-// commit holds for the one model (missing from the first commit). MigrateAttachmentsAsFile and
-// ImportFileAsListItemAttachment are carried over from another version's file (TaskRunner.Core.cs, out of the build) onto
-// 032's item, folder and file; the others are written from their callers: TaskRunnerCore.cs's area and permission
+// commit holds for the one model (missing from the first commit), written from their callers (TaskRunner.Core.cs's
+// attachments as files hand ImportFile the source's modified time): TaskRunnerCore.cs's area and permission
 // handlers (MigrateSubArea, MigrateUser), .4 (InitializeListItemExport) and .10 (ImportFile from a stream).
 #if MAIN_TASKRUNNERCORE
 using System;
@@ -78,6 +77,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         /// <summary>Imports the content of a stream into the destination file, as ImportFile does with a server response:
         /// prepared, begun, uploaded, then tracked.</summary>
+        /// <summary>TaskRunner.Core.cs's form (an attachment stored as a file): the source's modified time, which the file's
+        /// system data takes, in place of its path (the file's own address stands for it in the logs).</summary>
+        private void ImportFile(SPFile file, DateTime sourceModified, double innerProcessIndex, Stream content)
+        {
+            _fileTimeLastModified = sourceModified;
+            ImportFile(file, file.Url, innerProcessIndex, content);
+        }
+
         private void ImportFile(SPFile file, string absoluteSourceFilePath, double innerProcessIndex, Stream content)
         {
             if (PrepareFileImport(file, absoluteSourceFilePath, innerProcessIndex) && BeginFileImport(file, innerProcessIndex))
@@ -105,58 +112,6 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             else
             {
                 _isFileImportFailed = true;
-            }
-        }
-
-        /// <summary>Stores a source file as an attachment of a new item in the destination folder (lists that hold no
-        /// documents). Carried over from TaskRunner.Core.cs.</summary>
-        private void ImportFileAsListItemAttachment(SPFolder destinationFolder, object sourceFile, string fileName, double innerProcessIndex, Stream content, double fileSize)
-        {
-            try
-            {
-                _targetItem = null;
-                _isPreExportActionDone = false;
-                ImportListItem(null, destinationFolder, false, ref _targetItem, fileName);
-
-                // The attachment is added only when a target item was found or created.
-                if (_targetItem != null && content != null)
-                {
-                    // The content is copied to memory and rewound so it is read from the start.
-                    MemoryStream memStream = new MemoryStream();
-                    content.CopyTo(memStream);
-                    memStream.Position = 0;
-                    // (The other version checks the item out first; 032's items of a list that holds no documents have
-                    // no check-out.)
-                    AddAttachment(memStream, _targetItem, fileName);
-                }
-            }
-            catch (Exception ex)
-            {
-                _actionResult = -801;
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskRunnerCore", "ImportFileAsListItemAttachment", ex.Message);
-            }
-        }
-
-        /// <summary>Stores an attachment of a source item as a file in the destination folder (the attachments-as-files
-        /// option). Carried over from TaskRunner.Core.cs.</summary>
-        internal void MigrateAttachmentsAsFile(string attachmentPath, SPListItem sourceItem, SPFolder destinationFolder)
-        {
-            try
-            {
-                Stream content = sourceItem._GetAttachment(attachmentPath);
-                content.Position = 0;
-                _fileSize = GetSizeFromBytesToKB(content.Length);
-                _actionFileSize = _fileSize.ToString();
-                // The size is in KB and adds to the run total, even if the upload later fails.
-                _totalSize += _fileSize;
-                // The file name is the text after the last separator of the attachment path.
-                string fileName = attachmentPath.Substring(attachmentPath.LastIndexOf('/') + 1);
-                SPFile file = _destinationList.UploadFile(fileName, destinationFolder.RelativeUrl + "/" + fileName, true);
-                ImportFile(file, attachmentPath, 1, content);
-            }
-            catch (Exception ex)
-            {
-                ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskRunnerCore", "MigrateAttachmentsAsFile", ex.Message);
             }
         }
     }

@@ -145,49 +145,6 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             bool isCreatedByXPlica;
             return CreateFolder(sourceFolder, destinationFolder, doesRequireFolderCreation, _isListCreatedByXPlica, out destinationSPFolder, out isCreatedByXPlica);
         }
-
-        /// <summary>
-        /// The attachments of a list item that goes into a document library (.14): each attachment becomes a file of the
-        /// destination folder, prepared, begun and written as a file import (PrepareFileImport, BeginFileImport), and
-        /// tracked. Carried over from another version's form (TaskRunner.Core.cs, out of the build), which hands the
-        /// item's attachments to an attachment handler that imports each as a file of the folder.
-        /// </summary>
-        private void ImportListItemAttachmentAsFile(SPListItem sourceItem, SPFolder destinationFolder)
-        {
-            if (sourceItem == null || destinationFolder == null || !sourceItem.HasAttachments || sourceItem.Attachments == null)
-            {
-                return;
-            }
-            for (int index = 0; index < sourceItem.Attachments.Count; index++)
-            {
-                string attachmentUrl = sourceItem.Attachments[index];
-                try
-                {
-                    string fileName = attachmentUrl.Substring(attachmentUrl.LastIndexOf('/') + 1);
-                    SPFile sourceFile = sourceItem.ParentWeb.GetFile(attachmentUrl);
-                    using (Stream content = sourceFile != null ? sourceFile.OpenBinary() : null)
-                    {
-                        if (content == null)
-                        {
-                            continue;
-                        }
-                        SPFile targetFile = _destinationList.UploadFile(fileName, destinationFolder.RelativeUrl.TrimEnd('/') + "/" + fileName, true);
-                        if (targetFile != null && PrepareFileImport(targetFile, attachmentUrl, 1) && BeginFileImport(targetFile, 1))
-                        {
-                            _actionSource = attachmentUrl;
-                            _actionSourceItemName = fileName;
-                            _actionDestinationItemName = fileName;
-                            targetFile.UploadFile(content, string.Empty, true, true);
-                            TrackImportProcess();
-                        }
-                    }
-                }
-                catch (Exception ex)
-                {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(LogType.ERROR, "ImportListItemAttachmentAsFile", ex.Message, attachmentUrl);
-                }
-            }
-        }
     }
 }
 #endif

@@ -16,6 +16,8 @@ namespace Pelvera.XPlica.Exporting.Model
         UpdateInDifferentLocation = Update,
         // The names that 039's task report builder (ActivityLogExport.TaskReportBuilder, another version's vocabulary) uses:
         // an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
-        UseExistingWebItem = Update
+        UseExistingWebItem = Update,
+        // The name that TaskRunner.Core.cs (another version) skips a file's item with: a value of its own.
+        DoNotImport = 2
     }
 }

@@ -6,7 +6,7 @@ using Pelvera.DMS;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.Windows.Application.Error;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.XPlica.Exporting.Model;
 using Pelvera.XPlica.Exporting.Model.BulkDocumentActions;
 using Pelvera.XPlica.Exporting.Model.Repair;
