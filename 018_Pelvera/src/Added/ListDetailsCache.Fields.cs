@@ -42,6 +42,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private Dictionary<string, ContentTypeSource> _usedContentTypes = new Dictionary<string, ContentTypeSource>();
         private List<IContentTypeField> _localLookupCachingFields = new List<IContentTypeField>();
         private List<IContentTypeField> _taxonomyHiddenNoteFields = new List<IContentTypeField>();
+        // Cleared where the destination structure the migration needs could not be made (.7's IsSourceStructureCreated).
+        private bool _canProceedMigration = true;
         private Dictionary<ISourceList, IContentTypeField> _listWithLookupColumns = new Dictionary<ISourceList, IContentTypeField>();
         private Dictionary<IContentTypeField, StringCollection> _defaultChoiceFields = new Dictionary<IContentTypeField, StringCollection>();
 
@@ -63,6 +65,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 PrepareTaxonomyHiddenNoteFields();
                 AssociateSpecificValueFields();
                 PrepareExternalSourceAssociatedColumns(columns);
+                AssociateSourceListViews();
             }
         }
 

@@ -356,3 +356,11 @@ namespace Pelvera.Office.DocumentViewer.FolderExplorer { }
 namespace Pelvera.XPlica.Exporting.Analysis { }
 namespace XPlicaListManagement15 { }
 namespace Pelvera.Windows.Common { }
+namespace Pelvera.Office.DocumentViewer.FolderExplorer { }
+namespace Pelvera.Windows.Application.Miscellaneous { }
+namespace Pelvera.SharePoint.Add { }
+namespace Pelvera.XPlica.Exporting.Model.ConfigurationSchemaModel { }
+namespace Pelvera.SharePoint.Remoting.DMS { }
+namespace Pelvera.SharePoint.Remoting.Console { }
+namespace Pelvera.SharePoint.Share { }
+namespace Pelvera.SharePoint.ContentObjectModel { }

@@ -23,6 +23,8 @@ namespace Pelvera.XPlica
         /// <summary>
         /// The name is read from a column of the metadata file (018's runner, TaskRunnerCore.23).</summary>
         TakeFromColumn,
+        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        Use = TakeFromColumn,
         /// <summary>
         /// The name given in the task (018's runner, TaskRunnerCore.23).</summary>
         SetManually,
@@ -75,6 +77,8 @@ namespace Pelvera.XPlica
         /// Content type metadata will be mapped to a content type column in SharePoint.
         /// </summary>
         SharePointColumn,
+        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        RetainExistingMapping = SharePointColumn,
         /// <summary>
         /// Content type is taken from a column of the external metadata source (ListDetailsCache in 018).
         /// </summary>
@@ -166,6 +170,8 @@ namespace Pelvera.XPlica
         /// SharePoint dates will be updated with the corresponding dates.
         /// </summary>
         SharePointColumn,
+        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        Use = SharePointColumn,
         /// <summary>
         /// File System dates will be updated with the corresponding dates.
         /// </summary>
@@ -236,6 +242,8 @@ namespace Pelvera.XPlica
         /// SharePoint users will be updated
         /// </summary>
         SharePointColumn,
+        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        Use = SharePointColumn,
         /// <summary>
         /// File System users will be updated
         /// </summary>
@@ -343,6 +351,8 @@ namespace Pelvera.XPlica
         /// Common Check In Comments will be applied on imported items.
         /// </summary>
         FromSource,
+        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        RetainExistingMapping = FromSource,
         /// <summary>
         /// Common Check In Comments will not applied on imported items
         /// </summary>

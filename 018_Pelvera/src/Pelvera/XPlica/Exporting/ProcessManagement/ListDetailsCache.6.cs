@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using Pelvera.Windows.Application.Logging;
+using static Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.SharePoint.Remoting.DMS;
 using Pelvera.SharePoint.Remoting.Console;
 using Pelvera.SharePoint.Share;
@@ -54,7 +55,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             // handling below clears it.
                             destinationView = this.GetAssociateDestinationView(sharePointView);
                             // While mapping, duplicate views are considered. Duplicate views are deleted and the process continues.
-                            if (this._taskSettings.Metadata.viewOption == MetadataSettings.ExistingViewSettingsOptions.Overwrite && _destinationList.ListTemplateID != 102 && _destinationList.ListTemplateID != 108)
+                            if (this._taskSettings.Metadata.viewOption == Model.MetadataSettings.ExistingViewSettingsOptions.Overwrite && _destinationList.ListTemplateID != 102 && _destinationList.ListTemplateID != 108)
                             {
                                 // The title match here ignores case, while the count queries
                                 // further down compare titles exactly. A destination view whose
@@ -149,7 +150,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // ExportAll is the only case that checks the overwrite option
                                 // again here. It adds the extra condition on destination template
                                 // id 108 and on the destination view's Form prefix.
-                                if (this._taskSettings.Metadata.viewOption == MetadataSettings.ExistingViewSettingsOptions.Overwrite)
+                                if (this._taskSettings.Metadata.viewOption == Model.MetadataSettings.ExistingViewSettingsOptions.Overwrite)
                                 {
                                     if (sharePointView.Title.Equals(br.afa(), StringComparison.InvariantCultureIgnoreCase) || sharePointView.Title.Equals(br.afb(), StringComparison.InvariantCultureIgnoreCase) || sharePointView.Title.Equals(br.afc(), StringComparison.InvariantCultureIgnoreCase) || destinationView.ParentList.ListTemplateID == 108)
                                     {
@@ -203,7 +204,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             destinationView = this.GetAssociateDestinationView(sharePointView);
 
                                             // While mapping, duplicate views are considered. Duplicate views are deleted and the process continues.
-                                            if (this._taskSettings.Metadata.viewOption == MetadataSettings.ExistingViewSettingsOptions.Overwrite && _destinationList.ListTemplateID != 102 && _destinationList.ListTemplateID != 108)
+                                            if (this._taskSettings.Metadata.viewOption == Model.MetadataSettings.ExistingViewSettingsOptions.Overwrite && _destinationList.ListTemplateID != 102 && _destinationList.ListTemplateID != 108)
                                             {
                                                 IEnumerable<SharePointListView> dupCheckDestinationView = from v in this._destinationList.SharePointViews.Cast<SharePointListView>() where String.Equals(sharePointView.Title, v.Title, StringComparison.InvariantCultureIgnoreCase) select v;
                                                 if (dupCheckDestinationView != null)
@@ -395,7 +396,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             destinationView = this.GetAssociateDestinationView(sharePointView);
 
                                             // While mapping, duplicate views are considered. Duplicate views are deleted and the process continues.
-                                            if (this._taskSettings.Metadata.viewOption == MetadataSettings.ExistingViewSettingsOptions.Overwrite && _destinationList.ListTemplateID != 102 && _destinationList.ListTemplateID != 108)
+                                            if (this._taskSettings.Metadata.viewOption == Model.MetadataSettings.ExistingViewSettingsOptions.Overwrite && _destinationList.ListTemplateID != 102 && _destinationList.ListTemplateID != 108)
                                             {
                                                 IEnumerable<SharePointListView> dupCheckDestinationView = from v in this._destinationList.SharePointViews.Cast<SharePointListView>() where String.Equals(sharePointView.Title, v.Title, StringComparison.InvariantCultureIgnoreCase) select v;
                                                 if (dupCheckDestinationView != null)
@@ -484,7 +485,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     #endregion
                 }
                 // Delete duplicate views
-                if (this._taskSettings.Metadata.viewOption == MetadataSettings.ExistingViewSettingsOptions.Overwrite && _ExistingViewsToBeDeleted != null)
+                if (this._taskSettings.Metadata.viewOption == Model.MetadataSettings.ExistingViewSettingsOptions.Overwrite && _ExistingViewsToBeDeleted != null)
                 {
                     foreach (string dupID in _ExistingViewsToBeDeleted)
                     {
@@ -530,12 +531,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             bool rt = false;
             int columnCounter = 0;
-            foreach (SPA.ViewField field in sourceView.ViewFields)
+            foreach (SPField field in sourceView.ViewFields)
             {
                 // The flag is true until a name match is found, so true here means the field has
                 // not matched yet and the display-name lookup below is still needed.
                 bool isColumnExists = true;
-                foreach (SPA.ViewField destinationField in this._destinationList.Fields)
+                foreach (SPField destinationField in this._destinationList.Fields)
                 {
                     // This starts as the destination field's own name. It is replaced by a mapped
                     // destination name only when internal-name mapping applies and a mapping rule

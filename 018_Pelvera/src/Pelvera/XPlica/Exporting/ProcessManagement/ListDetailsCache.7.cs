@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using Pelvera.CSOM.Lists;
+using Pelvera.SharePoint.Remoting.Lists;
 using Pelvera.Windows.Application.Logging;
 using System.IO;
 using XPlicaListManagement15;
@@ -11,10 +11,10 @@ using System.Linq;
 using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.WorkflowServices;
 using Pelvera.SharePoint.Remoting;
-using Version = Pelvera.SharePoint.Remoting.Version;
-using List = Pelvera.CSOM.Lists.List;
-using View = Pelvera.CSOM.Lists.View;
-using Field = Pelvera.CSOM.Lists.Field;
+using Version = Pelvera.SharePoint.Remoting.SPVersion;
+using List = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
+using View = Pelvera.XPlica.Exporting.ProcessManagement.ListDetailsCache.FilePathInformation;
+using Field = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
@@ -343,6 +343,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return mappedField;
         }
 
+#if !MAIN_TASKRUNNERCORE
         /// <summary>
         /// The lists are disposed and nulled before the other references are cleared. Each list is
         /// checked for null, so a second Dispose call skips the lists and only clears references
@@ -373,5 +374,6 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             _contentTypeField = null;
             _contentTypeIDField = null;//NOSONAR
         }
+#endif
     }
 }
