@@ -60,7 +60,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         public SPWeb Web => _field.ParentList.ParentWeb;
         public string WebURL => Web.Url;
-        public int SourceSiteDefaultLanguage => _field.ParentList.Locale;
+        /// <summary>The language of the column's list (every value of a column is read through it first); the program's where
+        /// the column stands in no list.</summary>
+        public int SourceSiteDefaultLanguage => _field.ParentList != null ? _field.ParentList.Locale : System.Globalization.CultureInfo.CurrentCulture.LCID;
         public string TaxonomySiteId => _field.TaxonomySspID;
         public FieldTaxonomy KeywordTaxonomyList => this;
         public SPField TaxonomyField => _field;
