@@ -22,6 +22,10 @@ Partial Module Startup
 
         Dim log As IErrorLogWriter = ErrorLog.CreateErrorLogWriter(LogFileType.Text)
         log.ErrorLogPath = Pelvera.DMS.TaskManager.CommonAppDataPath
+        ' The user data folders that the updater's and the migrator's pages return to after a file dialog (the missing host
+        ' made them).
+        IO.Directory.CreateDirectory(Pelvera.DMS.TaskManager.CommonUserDataPath)
+        IO.Directory.CreateDirectory(Pelvera.XPlica.TaskManagerBase.CommonUserDataPath)
 
         If Not IsLicensed() Then
             ErrorLog.ActiveErrorLogWriter.WriteToLog(NameOf(Startup), NameOf(Main), NameOf(IsLicensed))
@@ -76,7 +80,7 @@ Partial Module Startup
     ''' (as the list exporter's task manager copies a task).
     ''' </summary>
     Friend Function CopyTask(ByVal taskName As String, ByVal taskType As String, ByVal newTaskName As String) As Boolean
-        If Pelvera.DMS.TaskManager.IsTaskExists(newTaskName) Then Return False
+        If Not Pelvera.DMS.TaskManager.IsTaskExists(taskName) OrElse Pelvera.DMS.TaskManager.IsTaskExists(newTaskName) Then Return False
         Dim schedule As Pelvera.Windows.Application.Schedule.ScheduleTaskSettings = Pelvera.DocKIT.AllList.Updating.Model.TaskSettings.CreateInstance(taskName, taskType).ScheduleSettings
         Dim copier As New ActivityLogExport.TaskCopier()
         copier.CopyTask(taskName, newTaskName, schedule.UserName, schedule.Password)

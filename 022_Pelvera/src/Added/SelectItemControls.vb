@@ -16,7 +16,6 @@ Namespace ListControls
         Public Property AdminCenterUrl As String
         Public Property EnableLeafNodeRefresh As Boolean
         Public Property ExcludeChildNodes As SPTreeNodeType
-        Public Property IncludeChildFiles As Boolean
         Public Property IncludeChildFolders As Boolean
         Public Property IncludeSearchNode As Boolean
         Public Property MaxNodeCount As Integer
@@ -32,8 +31,29 @@ Namespace ListControls
         Public Property UserName As String
         Public Property Web As Guid
 
-        ' The dialog's view menu: the chosen view, its site collection and whether hidden lists show.
+        ''' <summary>Whether a list's files are loaded (the tree's enumeration level File) or its folders only.</summary>
+        Public Property IncludeChildFiles As Boolean
+            Get
+                Return EnumerationLevel = SPTreeNodeType.File
+            End Get
+            Set(value As Boolean)
+                EnumerationLevel = If(value, SPTreeNodeType.File, SPTreeNodeType.Folder)
+            End Set
+        End Property
+
+        ' The dialog's view menu: the chosen view (the tree lists its items through it), its site collection and whether
+        ' hidden lists show.
+        Private _selectedView As Pelvera.Dockit.AllList.UIManagement.ViewModel
+
         Public Property SelectedView As Pelvera.Dockit.AllList.UIManagement.ViewModel
+            Get
+                Return _selectedView
+            End Get
+            Set(value As Pelvera.Dockit.AllList.UIManagement.ViewModel)
+                _selectedView = value
+                ViewID = If(value Is Nothing, Guid.Empty, value.Id)
+            End Set
+        End Property
         Public Property RootSiteCollectionUrl As Guid
         Public Property ShowHiddenLists As Boolean
         Public Property IncludeHiddenLists As Boolean
@@ -71,6 +91,24 @@ Namespace ListControls
 
         Public Sub RefreshSelectedNode(ByVal node As SPTreeNode)
             Reload(node)
+        End Sub
+
+        ''' <summary>The views of the list that the tree has opened, as the dialog's view menus take them.</summary>
+        Public Shadows Event ListChange(ByVal sender As Object, ByVal e As Pelvera.Dockit.AllList.UIManagement.ViewListChangeEventArgs)
+
+        Private Sub OnTreeListChange(ByVal sender As Object, ByVal e As ListChangeEventArgs) Handles MyBase.ListChange
+            Dim views As New List(Of Pelvera.Dockit.AllList.UIManagement.ViewModel)
+            If e.Views IsNot Nothing Then
+                For Each view As Pelvera.SharePoint.Remoting.SPView In e.Views
+                    views.Add(New Pelvera.Dockit.AllList.UIManagement.ViewModel With {.Title = view.Title, .Id = view.ID})
+                Next
+            End If
+            Dim args As New Pelvera.Dockit.AllList.UIManagement.ViewListChangeEventArgs(views)
+            If InvokeRequired Then
+                Invoke(New MethodInvoker(Sub() RaiseEvent ListChange(Me, args)))
+            Else
+                RaiseEvent ListChange(Me, args)
+            End If
         End Sub
 
     End Class

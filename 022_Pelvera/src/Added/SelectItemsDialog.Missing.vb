@@ -203,8 +203,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
                     End If
                     Dim targetUrl As String = _taskSettings.DestinationSite.TargetLibraryUrl
                     If Not String.IsNullOrEmpty(targetUrl) Then
-                        SetListName(targetUrl)
-                        LoadSource(targetUrl)
+                        OpenList(targetUrl)
                     End If
                 End If
 
@@ -220,6 +219,37 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
 #End Region
 
 #Region " Control handlers "
+        ''' <summary>
+        ''' Shows the list at listUrl (its view URL, as the list menu holds it, or its own URL) in the tree: the menu's button
+        ''' names it, it is the task's list, and Explore opens its folders. A URL of no list of the web is shown as it is.
+        ''' </summary>
+        Private Sub OpenList(ByVal listUrl As String)
+            _destinationList = Nothing
+            For Each list As SPList In _sourceWeb.GetSharePointLists()
+                If String.Equals(list.DefaultViewUrl, listUrl, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(list.AbsoluteUrl, listUrl, StringComparison.OrdinalIgnoreCase) Then
+                    _destinationList = list
+                End If
+            Next
+            If _destinationList Is Nothing Then
+                LoadSource(listUrl)
+                Return
+            End If
+            SetListName(_destinationList.DefaultViewUrl)
+            _destinationListUrl = _destinationList.AbsoluteUrl
+            _taskSettings.DestinationSite.TargetLibraryUrl = _destinationListUrl
+            FolderUrlTextBox.Text = String.Empty
+            LoadSource(_destinationListUrl)
+        End Sub
+
+        Private Sub ListDropDownMenuButton_DropDownItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles ListDropDownMenuButton.DropDownItemClicked
+            Dim listUrl As String = Nothing
+            If _listDetails IsNot Nothing AndAlso _listDetails.TryGetValue(e.ClickedItem.Text, listUrl) Then
+                OpenList(listUrl)
+                ShowListViewItemsCount()
+                ActivateButtons()
+            End If
+        End Sub
+
         Private Sub AddItemsToUpdateButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AddItemsToUpdateButton.Click
             ShowProcessStatusDialog(Nothing, ItemListEnumeratingStatusText)
             BindItemGrids()
@@ -260,8 +290,8 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
         End Sub
 
         Private Sub ConnectedSiteToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ConnectedSiteToolStripMenuItem.Click
-            If _sourceWeb IsNot Nothing AndAlso Not String.IsNullOrEmpty(_sourceWeb.ServerRelativeUrl) Then
-                LoadSource(_sourceWeb.ServerRelativeUrl.Trim())
+            If _sourceWeb IsNot Nothing AndAlso Not String.IsNullOrEmpty(_sourceWeb.Url) Then
+                LoadSource(_sourceWeb.Url.Trim())
             End If
         End Sub
 
@@ -287,10 +317,10 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
             End If
         End Sub
 
-        ''' <summary>Opens the folder typed under the chosen list, when it is a folder or a list of the web.</summary>
+        ''' <summary>Opens the folder typed under the chosen list (a tree path's "\" as "/"), when it is a folder or a list of the web.</summary>
         Private Sub ExploreButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExploreButton.Click
-            Dim folderPath As String = FolderUrlTextBox.Text
-            Dim listUrl As String = If(_destinationUrl, String.Empty)
+            Dim folderPath As String = FolderUrlTextBox.Text.Replace("\"c, "/"c)
+            Dim listUrl As String = If(_destinationListUrl, String.Empty)
             If String.IsNullOrEmpty(listUrl) Then Exit Sub
             If Not ValidateDestinationPath(listUrl) Then Exit Sub
             If String.IsNullOrEmpty(folderPath) Then

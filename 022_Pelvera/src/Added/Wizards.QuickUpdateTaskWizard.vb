@@ -44,10 +44,15 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards
 
         Public Sub New()
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 40}
+            ' The captions of the wizard frames' designers (TaskWizard/TaskWizardForm2, 039's LibraryTaskWizard).
             TaskCancelButton.Name = "TaskCancelButton"
+            TaskCancelButton.Text = "Cancel"
             FinishButton.Name = "FinishButton"
+            FinishButton.Text = "Finish"
             NextButton.Name = "NextButton"
+            NextButton.Text = "Next >"
             BackButton.Name = "BackButton"
+            BackButton.Text = "< Back"
             TaskCancelButton.DialogResult = DialogResult.None
             buttons.Controls.AddRange(New Control() {TaskCancelButton, FinishButton, NextButton, BackButton})
             Dim banner As New Panel With {.Dock = DockStyle.Top, .Height = 56}
@@ -58,6 +63,8 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards
             ContainerPanel.Name = "ContainerPanel"
             Controls.AddRange(New Control() {ContainerPanel, banner, buttons})
             ClientSize = New Drawing.Size(720, 520)
+            ' The title of the updater's own wizard frame (TaskWizard/TaskWizardForm.Designer.vb; hidden table, placeholder).
+            Text = Global.ResourceStrings.σ()
             StartPosition = FormStartPosition.CenterScreen
             AcceptButton = NextButton
         End Sub
@@ -73,7 +80,8 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards
                     _taskSettings.ActionType = action
                 End If
             End If
-            Text = WizardBaseObject.TaskName
+            ' An opened task's name follows its prefix (TaskWizard/TaskWizardForm.vb:129; hidden table, placeholder).
+            If WizardBaseObject.TaskName <> String.Empty Then Text = Global.ResourceStrings.bzw() & WizardBaseObject.TaskName
             Navigator = CreateNavigator(_taskSettings)
             Navigator.StartNavigation()
         End Sub

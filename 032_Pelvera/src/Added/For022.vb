@@ -175,10 +175,10 @@ Namespace Pelvera.SharePoint.Remoting.UI
 
     Partial Public Class SPTreeNode
 
-        ''' <summary>The node's kind, as the item-selection dialog reads it.</summary>
+        ''' <summary>The node's kind, as the item-selection dialog reads it: a list's file or item (File here) is its Document.</summary>
         Public ReadOnly Property SharePointTreeNodeType As SPTreeNodeType
             Get
-                Return Type
+                Return If(Type = SPTreeNodeType.File, SPTreeNodeType.Document, Type)
             End Get
         End Property
 
@@ -188,20 +188,6 @@ Namespace Pelvera.SharePoint.Remoting.UI
                 Return Url
             End Get
         End Property
-
-    End Class
-
-End Namespace
-
-Namespace Pelvera.Dockit.UIManagement
-
-    ''' <summary>A folder or file node of the site tree, as the item-selection dialog names it.</summary>
-    Public Class SharePointFileFolderTreeNode
-        Inherits Pelvera.SharePoint.Remoting.UI.SPTreeNode
-
-        Friend Sub New(ByVal treeNodeType As Pelvera.SharePoint.Remoting.UI.SPTreeNodeType, ByVal nodeText As String, ByVal nodeUrl As String)
-            MyBase.New(treeNodeType, nodeText, nodeUrl)
-        End Sub
 
     End Class
 

@@ -11,8 +11,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
     Partial Public Class CSOMRequestManager
 
         ''' <summary>
-        ''' Collects the items of a list folder (request.RelativeUrl, relative to the list root or
-        ''' server-relative) and hands each to the request: as a ListItemRequestResult, or, with
+        ''' Collects the items of a list folder (request.RelativeUrl, relative to the list root, to the
+        ''' web or server-relative) and hands each to the request: as a ListItemRequestResult, or, with
         ''' withXmlResult, as a ListItemRequestResultEx holding an ows_ row. Folders are reported only
         ''' with includeFolders; with CollectFolderOnly the files go to OnIgnore.
         ''' </summary>
@@ -22,14 +22,19 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 request.OnPrepareCollect()
                 Dim context As ClientContext = m_HttpRequestManager.CreateClientContext(request.Url)
                 Dim list As List = context.Web.Lists.GetById(request.ListGuid)
+                context.Load(list)
                 context.Load(list.RootFolder)
                 context.ExecuteQuery()
 
                 Dim folderUrl As String = list.RootFolder.ServerRelativeUrl
                 Dim relativeUrl As String = If(request.RelativeUrl, String.Empty).Trim()
                 If relativeUrl.Length > 0 AndAlso relativeUrl <> "/" Then
+                    Dim webRelative As String = Uri.UnescapeDataString(New Uri(request.Url).AbsolutePath).TrimEnd("/"c) & "/" & relativeUrl
                     If relativeUrl.StartsWith(folderUrl, StringComparison.OrdinalIgnoreCase) Then
                         folderUrl = relativeUrl
+                    ElseIf Not relativeUrl.StartsWith("/") AndAlso webRelative.StartsWith(folderUrl, StringComparison.OrdinalIgnoreCase) Then
+                        ' Relative to the web (the object search's list folder path, e.g. "Shared Documents/Reports").
+                        folderUrl = webRelative
                     Else
                         folderUrl = folderUrl.TrimEnd("/"c) & "/" & relativeUrl.Trim("/"c)
                     End If
@@ -51,6 +56,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 context.ExecuteQuery()
 
                 Dim total As Integer = items.Count
+                ' The object search (ISearchRequest) of a 2010 or later web reads the item result, not the row
+                ' (SPWeb.ObjectSearchHandler.OnCollect).
+                Dim xmlRows As Boolean = withXmlResult AndAlso Not (TypeOf request Is ISearchRequest AndAlso m_HttpRequestManager.VersionFamily > SPVersionFamily.SharePoint2007)
                 Dim document As New XmlDocument()
                 For Each item As ListItem In items
                     If m_HttpRequestManager.CancelRequested Then
@@ -59,10 +67,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     End If
                     Dim values As Dictionary(Of String, Object) = item.FieldValues
                     Dim isFolder As Boolean = item.FileSystemObjectType = FileSystemObjectType.Folder
-                    If isFolder AndAlso Not includeFolders Then Continue For
+                    ' The object search (the XML rows) tells a folder from a file itself.
+                    If isFolder AndAlso Not includeFolders AndAlso Not withXmlResult Then Continue For
 
                     Dim result As RequestResult
-                    If withXmlResult Then
+                    If xmlRows Then
                         Dim row As XmlElement = document.CreateElement("z", "row", "#RowsetSchema")
                         For Each pair As KeyValuePair(Of String, Object) In values
                             row.SetAttribute("ows_" & pair.Key, FieldText(pair.Value))
@@ -83,6 +92,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         itemResult.ListItemAllFields = values
                         itemResult.ListItem = item
                         itemResult.ListUrl = list.RootFolder.ServerRelativeUrl
+                        ' The list's base type names its items (a library's by file name, SPTreeView's ListItemCollectHandler).
+                        itemResult.BaseType = CInt(list.BaseType)
                         itemResult.ItemCount = total
                         itemResult.BatchItemCount = total
                         result = itemResult

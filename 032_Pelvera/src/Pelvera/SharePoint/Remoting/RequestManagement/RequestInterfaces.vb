@@ -163,9 +163,11 @@ Namespace Pelvera.SharePoint.Remoting
     Public Interface ISecurableObject
     End Interface
 
+    ' List is the level numbered 0: the object search stops once the list is found (ObjectSearchHandler.OnSearch reads
+    ' levels from 1 on as asking for the item query).
     Public Enum SearchType
-        Any
         List
+        Any
         Folder
         File
         ListItem

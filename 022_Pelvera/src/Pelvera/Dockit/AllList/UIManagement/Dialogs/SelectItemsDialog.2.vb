@@ -78,7 +78,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
 
 #Region " Private Methods "
 
-        Private Sub SelectItemsDialog_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+        Private Sub SelectItemsDialog_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
             ' The flag is turned off when the dialog closes so node enumeration does not continue
             ' after closing.
             _canEnumerateNodes = False
@@ -333,7 +333,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
         ''' <remarks>
         '''     Moves the selected list item one level up in the primary update list.
         ''' </remarks>        
-        Private Sub MoveUpButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub MoveUpButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveUpButton.Click
 
             Try
                 Dim selectedPrimaryRow As DataGridViewRow = UpdateItemsGrid.CurrentRow
@@ -367,7 +367,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
         ''' <remarks>
         '''     Moves the selected list item to the top in the primary update list.
         ''' </remarks>        
-        Private Sub MoveTopButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub MoveTopButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveTopButton.Click
 
             Try
                 Dim selectedPrimaryRow As DataGridViewRow = UpdateItemsGrid.CurrentRow
@@ -397,7 +397,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
         ''' <remarks>
         '''     Moves the selected list item to the bottom in the primary update list.
         ''' </remarks>        
-        Private Sub MoveLastButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub MoveLastButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveLastButton.Click
             Try
                 Dim selectedPrimaryRow As DataGridViewRow = UpdateItemsGrid.CurrentRow
                 Dim lastPrimaryRow As DataGridViewRow = UpdateItemsGrid.Rows(UpdateItemsGrid.Rows.Count - 1)
@@ -423,7 +423,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
         ''' <remarks>
         '''     Moves the selected list item one level down in the primary update list.
         ''' </remarks>        
-        Private Sub MoveDownButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub MoveDownButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveDownButton.Click
             Try
                 Dim selectedPrimaryRow As DataGridViewRow = UpdateItemsGrid.CurrentRow
                 ' On the last row, Index + 1 is past the end, so this throws. The error is logged
@@ -452,7 +452,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
         ''' <param name="sender">The source of the event.</param>
         ''' <param name="e">The <see cref="System.EventArgs"></see> instance containing the event data.</param>
         Private Sub SourceTreeView_GotFocus(ByVal sender As System.Object, _
-                                            ByVal e As System.EventArgs)
+                                            ByVal e As System.EventArgs) Handles SourceTreeView.GotFocus
             ' Records that the tree view last had focus. The list view handler resets this.
             isExplorerViewSelectedPreviously = True
         End Sub
@@ -465,7 +465,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
         ''' <param name="sender">The source of the event.</param>
         ''' <param name="e">The <see cref="System.EventArgs"></see> instance containing the event data.</param>
         Private Sub SourceListView_GotFocus(ByVal sender As System.Object, _
-                                            ByVal e As System.EventArgs)
+                                            ByVal e As System.EventArgs) Handles SourceListView.GotFocus
             isExplorerViewSelectedPreviously = False
         End Sub
 
@@ -480,10 +480,10 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
         '''     Displaying specific item in source listview control.
         ''' </remarks>
         Private Sub SourceTreeView_AfterSelect(ByVal sender As System.Object, _
-                                               ByVal e As System.Windows.Forms.TreeViewEventArgs)
-            ' The node is cast to SharePointFileFolderTreeNode. A node of another type makes the
+                                               ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles SourceTreeView.AfterSelect
+            ' The node is one of the site tree's nodes (SPTreeNode). A node of another type makes the
             ' cast throw.
-            Dim selectedNode As Pelvera.Dockit.UIManagement.SharePointFileFolderTreeNode = CType(e.Node, Pelvera.Dockit.UIManagement.SharePointFileFolderTreeNode)
+            Dim selectedNode As SPTreeNode = CType(e.Node, SPTreeNode)
 
             If selectedNode Is Nothing Then
                 ExpandFirstNode(SourceTreeView)

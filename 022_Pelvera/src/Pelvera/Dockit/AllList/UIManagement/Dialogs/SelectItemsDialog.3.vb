@@ -18,7 +18,7 @@ Partial Public Class SelectItemsDialog
 #End Region
 
 #Region "Select Items to Update ToolStrip Event Handlers"
-    Private Sub SourceTreeView_ListChange(ByVal sender As Object, ByVal e As ViewListChangeEventArgs)
+    Private Sub SourceTreeView_ListChange(ByVal sender As Object, ByVal e As ViewListChangeEventArgs) Handles SourceTreeView.ListChange
         Try
 
             ' Cleared first so views from the previously shown list do not remain in the menu.
@@ -39,7 +39,7 @@ Partial Public Class SelectItemsDialog
             ErrorLog.ActiveErrorLogWriter.WriteToLog([Module], BrowseViewListLoadError, ex.Message)
         End Try
     End Sub
-    Private Sub DestinationTreeView_ListChange(ByVal sender As Object, ByVal e As ViewListChangeEventArgs)
+    Private Sub DestinationTreeView_ListChange(ByVal sender As Object, ByVal e As ViewListChangeEventArgs) Handles SourceTreeView.ListChange
         Try
 
             DestinationViewList.Items.Clear()
