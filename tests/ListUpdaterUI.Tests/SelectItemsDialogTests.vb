@@ -80,8 +80,9 @@ Public Class SelectItemsDialogTests
     End Function
 
     ''' <summary>
-    ''' The list menu opens a list in the tree; a folder chosen in the tree fills the folder box and enables Up; Explore
-    ''' opens the typed folder; folders only leaves the files out; the connected site opens the web.
+    ''' The list menu opens a list in the tree (its views in the view menus); a folder chosen in the tree fills the folder
+    ''' box and enables Up, which goes back to the list; folders only leaves the files out; Explore opens the folder typed as
+    ''' the tree writes it; the connected site opens the web.
     ''' </summary>
     <Fact>
     Public Sub ListMenuTreeExploreAndOptionsBrowseTheSite()
@@ -103,13 +104,14 @@ Public Class SelectItemsDialogTests
             Dim library As TreeNode = dialog.SourceTreeView.Nodes(0)
             dialog.SourceTreeView.SelectedNode = library
             WaitFor(Function() Names(dialog.SourceListView) = "a.txt,b.txt,Reports")
-            seen.Add(Names(dialog.SourceListView) & "|" & dialog.UpToolStripButton.Enabled)
+            seen.Add(Names(dialog.SourceListView) & "|" & dialog.UpToolStripButton.Enabled & "|" & (dialog.SourceViewList.Items.Count > 0) & "|" & (dialog.DestinationViewList.Items.Count > 0))
             Dim reports As TreeNode = library.Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "Reports")
             dialog.SourceTreeView.SelectedNode = reports
             WaitFor(Function() Names(dialog.SourceListView) = "r.txt")
             seen.Add(dialog.FolderUrlTextBox.Text & "|" & Names(dialog.SourceListView) & "|" & dialog.UpToolStripButton.Enabled)
 
-            dialog.SourceTreeView.SelectedNode = library
+            dialog.UpToolStripButton.PerformClick()
+            seen.Add(dialog.SourceTreeView.SelectedNode.Text & "|" & dialog.UpToolStripButton.Enabled)
             dialog.SourceFoldersOnlyOption.PerformClick()
             WaitFor(Function() Names(dialog.SourceListView) = "Reports")
             seen.Add(Names(dialog.SourceListView))
@@ -127,8 +129,9 @@ Public Class SelectItemsDialogTests
         End Using
         Assert.Equal({"Projects,Shared Documents",
                       "Shared Documents|Shared Documents|" & _siteUrl & "/Shared Documents",
-                      "a.txt,b.txt,Reports|False",
+                      "a.txt,b.txt,Reports|False|True|True",
                       "\Reports|r.txt|True",
+                      "Shared Documents|False",
                       "Reports",
                       "Reports",
                       "Updater"}, seen)

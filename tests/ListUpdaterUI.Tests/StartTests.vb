@@ -7,7 +7,8 @@ Imports Pelvera.Windows.Application.Logging
 ''' <summary>
 ''' The list updater's start (starts/ListUpdater), behind its licence check (Startup.Run).
 ''' Job 6, copy a task under a new name: the start (starts/ListUpdater) with the arguments
-''' "task type copy new-name", behind its licence check, through 022's task copier.
+''' "task type copy new-name", behind its licence check, through 022's task copier (a taken name or a task that no saved
+''' task has copies nothing).
 ''' </summary>
 Public Class StartTests
 
@@ -15,7 +16,7 @@ Public Class StartTests
     Private Const UpdatingTask As String = "AllListUpdatingBatchMode"
 
     <Fact>
-    Public Sub CopyArgumentsSaveTheTaskUnderTheNewNameAndRefuseATakenName()
+    Public Sub CopyArgumentsSaveTheTaskUnderTheNewNameAndRefuseATakenNameOrAMissingTask()
         Dim root As String = Path.Combine(Path.GetTempPath(), "allListStart_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(root)
         Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", root)
@@ -28,6 +29,7 @@ Public Class StartTests
             Assert.True(task.Save(True))
 
             Assert.False(ListUpdater.Startup.Run({"UpdateContacts", UpdatingTask, "copy", "UpdateContacts"}))
+            Assert.False(ListUpdater.Startup.Run({"NoSuchTask", UpdatingTask, "copy", "NoSuchTask2"}))
             Assert.True(ListUpdater.Startup.Run({"UpdateContacts", UpdatingTask, "copy", "UpdateContacts2"}))
 
             Dim copy As TaskSettings = TaskSettings.CreateInstance("UpdateContacts2", UpdatingTask)
