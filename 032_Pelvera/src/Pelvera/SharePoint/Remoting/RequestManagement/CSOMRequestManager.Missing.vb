@@ -13,8 +13,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' <summary>
         ''' Collects the items of a list folder (request.RelativeUrl, relative to the list root, to the
         ''' web or server-relative) and hands each to the request: as a ListItemRequestResult, or, with
-        ''' withXmlResult, as a ListItemRequestResultEx holding an ows_ row. Folders are reported only
-        ''' with includeFolders; with CollectFolderOnly the files go to OnIgnore.
+        ''' withXmlResult, as a ListItemRequestResultEx holding an ows_ row (but to the object search of a
+        ''' 2010 or later web). Folders are reported with includeFolders or withXmlResult; with
+        ''' CollectFolderOnly the files go to OnIgnore.
         ''' </summary>
         Friend Sub CollectListItems(ByVal request As IListItemCollectRequest, ByVal includeFolders As Boolean, ByVal recursive As Boolean, ByVal withXmlResult As Boolean)
             Dim state As ListItemCollectState = ListItemCollectState.EndByComplete
