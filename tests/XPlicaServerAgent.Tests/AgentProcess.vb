@@ -56,6 +56,9 @@ Public NotInheritable Class AgentProcess
         info.WorkingDirectory = WorkFolder
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         info.EnvironmentVariables("SP_STANDIN_ROOT") = StoreRoot
+        ' The single-instance lock (stubs/NamedMutex) is a file in the temp folder: a folder of this run's own keeps an
+        ' agent that another test run on the machine holds from refusing this one ("Another instance is already running").
+        info.EnvironmentVariables("TMPDIR") = WorkFolder
         info.RedirectStandardOutput = True
         info.RedirectStandardError = True
         Dim started As Process = Process.Start(info)
