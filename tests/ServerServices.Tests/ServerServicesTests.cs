@@ -107,6 +107,39 @@ namespace ServerServices.Tests
         }
 
         [Fact]
+        public void ImporterService_VerifiesItsOwnHeadersAndSetsTheItemsDatesAndAuthors()
+        {
+            // 025 (the importer's service under _vti_bin/DocKIT), with its own handshake values (placeholders).
+            var url = AddItem("Imported", 100, "imported item");
+            int carol = User("TEST\\carol");
+            var created = new DateTime(2002, 3, 4, 5, 6, 7, DateTimeKind.Utc);
+            var details = new SPMetadataUpdateDetails
+            {
+                UpdateType = SPMetadataUpdateType.UpdateSystemDates | SPMetadataUpdateType.UpdateSystemUsers,
+                SystemDateUpdateType = SPSystemDateUpdateType.UpdateCreated,
+                SystemUserUpdateType = SPSystemUserUpdateType.UpdateCreatedBy,
+                Created = created, CreatedBy = carol.ToString()
+            };
+            var service = _host.Service<XPlicaService>("DocKIT");
+            service.SPServiceHeaderValue = new SPServiceHeader { ServiceParity = ClientHeaders.Encrypt("FetcherParity"), ServiceVersion = "ServiceVersion" };
+            Assert.Throws<SoapException>(() => service.Verify());
+            service.SPServiceHeaderValue = new SPServiceHeader { ServiceParity = ClientHeaders.Encrypt("ParityConstant"), ServiceVersion = "ServiceVersion" };
+            Assert.True(service.Verify());
+            service.SPMetadataUpdaterHeaderValue = new SPMetadataUpdaterHeader
+            {
+                ServiceTicket = service.SPServiceHeaderValue.ServiceTicket,
+                RequestToken = ClientHeaders.RequestToken((int)details.UpdateType),
+                RequestParity = ClientHeaders.Encrypt("UpdaterParityConstant")
+            };
+
+            service.UpdateListItemSystemMetadata(url, details);
+
+            var item = ReadItem(url);
+            Assert.Equal(created, ((DateTime)item["Created"]).ToUniversalTime());
+            Assert.Equal(carol, ((FieldUserValue)item["Author"]).LookupId);
+        }
+
+        [Fact]
         public void UpdateSystemMetadata_ApprovesAFileAndOverwriteCheckInChecksItIn()
         {
             var ctx = Client();
