@@ -118,9 +118,11 @@ Public Class SharePointAgentTests
     Public Sub UpdateUserNameAndPasswordStoresTheAccountAndAnEmptyUserRunsUnderTheAgentsAccount()
         Dim client As ISharePointAgent = agent.CreateClient()
 
-        Assert.Equal("Updated", client.UpdateUserNameAndPassword("svc-migration", AgentProcess.EncryptPassword("S3cret!"), "CONTOSO"))
-        Dim lastAccountLine As String = ReadAgentLog().Where(Function(l) l.Contains("updateUsernameAndPassword")).Last()
-        Assert.EndsWith(vbTab & "svc-migration", lastAccountLine)
+        ' The log is the machine's (Mono's common application data folder), which agents of other runs write too: the
+        ' account's name is this run's own.
+        Dim account As String = "svc-migration-" & agent.Port
+        Assert.Equal("Updated", client.UpdateUserNameAndPassword(account, AgentProcess.EncryptPassword("S3cret!"), "CONTOSO"))
+        Assert.Contains(ReadAgentLog(), Function(l) l.Contains("updateUsernameAndPassword") AndAlso l.EndsWith(vbTab & account))
 
         Assert.Equal("Updated", client.UpdateUserNameAndPassword("", AgentProcess.EncryptPassword("S3cret!"), ""))
         WriteSiteFile(Path.Combine(agent.StoreRoot, "sp.test", "sites", "own"), "a.txt", "12345")
