@@ -473,7 +473,7 @@ Partial Public Class MainForm
                     ' the extension. For example, "report.v2.csv" gives extension "csv" and
                     ' base name "report.v2".
                     sPos = InStrRev(FileBaseName, FileExtensionSeparator) 'check whether user givens file extension within metadata file name
-                    strExt = Mid(FileBaseName, sPos + 1)
+                    strExt = Mid(FileBaseName, sPos + FileExtensionSeparator.Length)
                     ' Only the three known formats are taken from the typed name. Any other
                     ' suffix stays part of the base name, and the combo box format is used as
                     ' the extension.

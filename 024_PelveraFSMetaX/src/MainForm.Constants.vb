@@ -101,8 +101,17 @@ Partial Public Class MainForm
 #Region " Missing values "
 
     Private Const STRING_EMPTY As String = ""
-    Private Const FileExtensionSeparator As String = "."
-    Private Const FILE_EXTENSION_SEPARATOR As String = "."
+    ''' <summary>The separator the writer puts between the metadata file's name and format (ExportMetadataToFile).</summary>
+    Private ReadOnly Property FileExtensionSeparator As String
+        Get
+            Return My.Resources._fstExtn
+        End Get
+    End Property
+    Private ReadOnly Property FILE_EXTENSION_SEPARATOR As String
+        Get
+            Return My.Resources._fstExtn
+        End Get
+    End Property
     ''' <summary>The path separator that the folder name check looks for.</summary>
     Private Const Dot As String = "\"
     Private Const FolderSeparator As String = "\"

@@ -164,9 +164,11 @@ Public Class FSMetaXTests
         form.MetadataFolderPathTextBox.Text = output
         form.MetadataFileNameTextBox.Text = "metadata"
         form.MetadataFileFormatCombobox.SelectedIndex = 0
-        CloseMessageBoxesDuring(Sub() form.GenerateButton.PerformClick())
+        _messages = CloseMessageBoxesDuring(Sub() form.GenerateButton.PerformClick())
         Return output
     End Function
+
+    Private _messages As List(Of String)
 
     <Fact>
     Public Sub GenerateWritesOneLinePerFileOfTheFolderAndItsSubFolder()
@@ -180,6 +182,11 @@ Public Class FSMetaXTests
             For Each name As String In New String() {"letter.docx", "budget.xlsx", "report.pdf", "photo.png", "notes.txt", Path.Combine("sub", "inner.txt")}
                 Assert.Single(lines, Function(l) l.Contains(Path.Combine(source, name)))
             Next
+            ' The closing prompt names the file that was written, and a second run into the same
+            ' file asks before overwriting it.
+            Assert.Contains(metadataFile, _messages.Last())
+            Dim again As List(Of String) = CloseMessageBoxesDuring(Sub() form.GenerateButton.PerformClick())
+            Assert.Equal("OverwriteExistinMetadataFileWarningText", again.First())
         Finally
             form.Dispose()
         End Try
@@ -214,17 +221,19 @@ Public Class FSMetaXTests
         Directory.CreateDirectory(output)
         Dim table As New DataTable()
         table.Columns.Add("Name")
-        OpenXmlManager.Write(Path.Combine(output, "metadata.xlsx"), "Files", table)
+        ' The metadata file's name and format are joined as the form writes them.
+        Dim workbook As String = "metadata" & Pelvera.FSMetaX.My.Resources._fstExtn & "xlsx"
+        OpenXmlManager.Write(Path.Combine(output, workbook), "Files", table)
         Dim form As MainForm = ShowMainForm()
         Try
             GetType(MainForm).GetMethod("AddFolder", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form, New Object() {source})
             form.MetadataFolderPathTextBox.Text = output
-            form.MetadataFileNameTextBox.Text = "metadata.xlsx"
+            form.MetadataFileNameTextBox.Text = workbook
             form.SheetNameTextBox.Text = "Files"
             Dim messages As List(Of String) = CloseMessageBoxesDuring(Sub() form.GenerateButton.PerformClick())
             Assert.Single(messages)
             Assert.Contains("Files", messages(0))
-            Assert.Equal(New String() {"metadata.xlsx"}, Directory.GetFiles(output).Select(Function(f) Path.GetFileName(f)).ToArray())
+            Assert.Equal(New String() {workbook}, Directory.GetFiles(output).Select(Function(f) Path.GetFileName(f)).ToArray())
         Finally
             form.Dispose()
         End Try
