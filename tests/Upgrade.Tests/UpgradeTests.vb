@@ -101,4 +101,36 @@ Public Class UpgradeTests
         ' The naming rules follow into the current config folder.
         Assert.True(File.Exists(Path.Combine(Pelvera.DMS.TaskManager.ConfigFolderPath, "NamingRules.XML")))
     End Sub
+
+    ''' <summary>
+    ''' The wizard as its window runs it: Next from the first page, the older version's folder on
+    ''' the location page, the selection page lists its tasks, and the last page upgrades them and
+    ''' hands on to the report.
+    ''' </summary>
+    <Fact>
+    Public Sub WindowLeadsFromTheFolderChoiceToTheReport()
+        Dim oldTask As New Pelvera.Dockit.Importing.Model.OldTaskSettings("", "LegacyImport")
+        oldTask.TaskName = "Alpha"
+        oldTask.TaskSettingsPath = Path.Combine(_folder, "Old", Global.Upgrade.StringTable.dz(), "Alpha")
+        Assert.True(oldTask.Save(False))
+
+        Using window As New Global.Hosting.MainWindow()
+            window.Show()
+            window.NextNavigationButton.PerformClick()
+            window.MainPanel.Controls.OfType(Of Global.Upgrade.OverviewView)().Single().LocationTextBox.Text = Path.Combine(_folder, "Old")
+            window.NextNavigationButton.PerformClick()
+            Dim selection As Global.Upgrade.UpgradeSelectionView = window.MainPanel.Controls.OfType(Of Global.Upgrade.UpgradeSelectionView)().Single()
+            Assert.Equal("Alpha", selection.ItemsGridView.Rows(0).Cells(1).Value)
+            window.NextNavigationButton.PerformClick()
+            Dim deadline As DateTime = DateTime.Now.AddMinutes(2)
+            Do Until window.MainPanel.Controls.OfType(Of Global.Upgrade.UpgradeReportView)().Any() OrElse DateTime.Now > deadline
+                System.Windows.Forms.Application.DoEvents()
+                Thread.Sleep(50)
+            Loop
+            Dim report As Global.Upgrade.UpgradeReportView = window.MainPanel.Controls.OfType(Of Global.Upgrade.UpgradeReportView)().Single()
+            Assert.Equal("Alpha", DirectCast(report.ReportGrid.DataSource, DataTable).Rows(0)("TaskName"))
+            Assert.True(window.FinishNavigationButton.Enabled)
+        End Using
+        Assert.True(Directory.Exists(Path.Combine(Pelvera.DMS.TaskManager.TasksFolderPath, "Alpha")))
+    End Sub
 End Class
