@@ -102,4 +102,29 @@ Public Class CleanupWizardTests
         Assert.Equal(1, _completed)
         Assert.True(File.Exists(Path.Combine(Utilities.ApplicationPaths.CommonDataFolder(), "Nightly export", "task.xml")))
     End Sub
+
+    ''' <summary>
+    ''' The wizard as its start runs it: the options page's choice, Next, and the progress page
+    ''' cleans up at once; Finish is offered when it is done.
+    ''' </summary>
+    <Fact>
+    Public Sub WindowRunsTheChosenCleanupAndOffersFinish()
+        CreateProductFolders()
+        Using window As New CleanupWizardStart.CleanupWizardForm()
+            window.Show()
+            Assert.False(window.BackNavigationButton.Enabled)
+            window.MainPanel.Controls.OfType(Of CleanupOptionsPage)().Single().CleanupWorkerFilesOption.Checked = True
+            window.NextNavigationButton.PerformClick()
+            Dim deadline As DateTime = DateTime.Now.AddMinutes(1)
+            Do Until window.FinishNavigationButton.Enabled OrElse DateTime.Now > deadline
+                System.Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.True(window.FinishNavigationButton.Enabled)
+            Assert.True(window.Settings.CleanupScheduledTasks)
+        End Using
+        For Each folder As String In ProductFolders()
+            Assert.False(Directory.Exists(folder), folder)
+        Next
+    End Sub
 End Class

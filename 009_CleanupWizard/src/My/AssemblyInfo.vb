@@ -1,3 +1,4 @@
 Imports System.Runtime.CompilerServices
 
 <Assembly: InternalsVisibleTo("CleanupWizard.Tests")>
+<Assembly: InternalsVisibleTo("CleanupWizard")>
