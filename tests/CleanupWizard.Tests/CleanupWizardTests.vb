@@ -104,6 +104,24 @@ Public Class CleanupWizardTests
     End Sub
 
     ''' <summary>
+    ''' Removing the stored profiles empties the product's credential profiles.
+    ''' </summary>
+    <Fact>
+    Public Sub StoredProfilesChoice_RemovesTheSavedProfiles()
+        Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Path.Combine(_folder, "credentials.xml"))
+        Try
+            Assert.True(Pelvera.DMS.ProfileManagerBase.AddProfile("TEST\alice", "secret"))
+            Dim settings As New CleanupSettings() With {.CleanupStoredProfiles = True}
+            Using progress As New CleanupProgressPage("CleanupProgress", settings, Me)
+                progress.RunCleanupWorker()
+            End Using
+            Assert.Empty(Pelvera.DMS.ProfileManagerBase.GetProfiles())
+        Finally
+            Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The wizard as its start runs it: the options page's choice, Next, and the progress page
     ''' cleans up at once; Finish is offered when it is done.
     ''' </summary>
