@@ -6,19 +6,19 @@ Namespace App.Lists
 ''' </summary>
 Public Class ListItemEventArgs
     Inherits EventArgs
-    Private _list As SiteManagement.ViewCollection2
+    Private _list As ViewCollection2
     Friend _itemGuid As Guid
     Friend _isChecked As Boolean
     Friend _changeKind As FilterListView
     Friend _baseType As SPBaseType
     Friend _position As Integer
     Friend _title As String
-    Friend Sub New(ByVal viewCollection As SiteManagement.ViewCollection2)
+    Friend Sub New(ByVal viewCollection As ViewCollection2)
         _list = viewCollection
         _itemGuid = Guid.Empty
         _isChecked = False
     End Sub
-    Public ReadOnly Property List() As SiteManagement.ViewCollection2
+    Public ReadOnly Property List() As ViewCollection2
         Get
             Return _list
         End Get

@@ -1430,7 +1430,7 @@ Namespace App.Lists
             Public Sub OnPrepareCollect(ByVal index As Integer) Implements ICollectProgress.OnPrepareCollect
             End Sub
 
-            Public ReadOnly Property Url As String
+            Public ReadOnly Property Url As String Implements ICollectProgress.Url
                 Get
                     Return _parentNode.ddi
                 End Get
@@ -1547,7 +1547,7 @@ Namespace App.Lists
                 End Get
             End Property
 
-            Public ReadOnly Property TraversedCount As Integer
+            Public ReadOnly Property TraversedCount As Integer Implements IUserCollectionView.TraversedCount
                 Get
                     Return _skipCount
                 End Get
@@ -1781,7 +1781,7 @@ Namespace App.Lists
             Public Sub OnCollect(ByVal result As CollectResult2) Implements IResultCollector.OnCollect
                 Dim baseType As Integer
                 Dim rowCount As Long
-                Dim fileResult As SearchQueries.FileInfo = CType(result, SearchQueries.FileInfo)
+                Dim fileResult As Pelvera.SharePoint.Remoting.Search.SearchRequestResult = CType(result, Pelvera.SharePoint.Remoting.Search.SearchRequestResult)
                 rowCount = fileResult.Count
                 ' These defaults stay for each result when GetIconIndex matches no suffix.
                 Dim iconIndex As Integer = 100

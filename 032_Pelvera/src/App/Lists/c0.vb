@@ -17,10 +17,10 @@ End Class
 
 Public Class NodeEventArgs
     Inherits System.EventArgs
-    Private nodeValue As SiteManagement.ResourceLinkRewriter
+    Private nodeValue As ResourceLinkRewriter
     Friend Children As System.Collections.ArrayList
 
-    Public Sub New(ByVal targetNode As SiteManagement.ResourceLinkRewriter)
+    Public Sub New(ByVal targetNode As ResourceLinkRewriter)
         Children = New System.Collections.ArrayList()
         nodeValue = targetNode
     End Sub
@@ -29,7 +29,7 @@ Public Class NodeEventArgs
             Children = CType(Value.Clone(), System.Collections.ArrayList)
         End Set
     End Property
-    Public ReadOnly Property Node() As SiteManagement.ResourceLinkRewriter
+    Public ReadOnly Property Node() As ResourceLinkRewriter
         Get
             Return nodeValue
         End Get

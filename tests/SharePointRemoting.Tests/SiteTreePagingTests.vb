@@ -1,0 +1,67 @@
+Imports System.Windows.Forms
+Imports App.Lists
+Imports Microsoft.SharePoint.Client.StandIn
+Imports Pelvera.SharePoint.Remoting.RequestManagement
+Imports Pelvera.SharePoint.Remoting.UI
+Imports Xunit
+
+''' <summary>
+''' The other version's site tree and list view (032 App/Lists): the tree pages through the tenant's OneDrive
+''' personal sites below its administration-centre node, and the list view adds only the rows its filter matches.
+''' </summary>
+Public Class SiteTreePagingTests
+    Implements IClassFixture(Of CsomSite)
+
+    Private ReadOnly _site As CsomSite
+
+    Public Sub New(ByVal site As CsomSite)
+        _site = site
+    End Sub
+
+    <Fact>
+    Public Sub SharePointTreeView_PagesThroughPersonalSites()
+        Dim host As String = New Uri(_site.SiteUrl).GetLeftPart(UriPartial.Authority)
+        For Each name As String In {"ann", "bob", "cid"}
+            SiteStore.EnsureWeb(host & "/personal/" & name, "OneDrive " & name, CsomSite.Domain & "\" & CsomSite.Login, "SPSPERS#10")
+        Next
+        Dim manager As HttpRequestManager = _site.CreateManager()
+        manager.Connect(_site.SiteUrl)
+        Using form As New Form(), tree As New SharePointTreeView()
+            form.Controls.Add(tree)
+            form.Show()
+            tree.RequestManager = manager
+            tree.AdminCenterUrl = _site.SiteUrl
+            tree.PageSize = 2
+            tree.LoadResources()
+
+            Dim admin As FolderTreeNode = CType(tree.Nodes(0), FolderTreeNode)
+            Assert.Equal(SPTreeNodeType.OneDriveAdminWeb, admin.ddh)
+            admin.Expand()
+            Dim firstPage As List(Of FolderTreeNode) = admin.Nodes.Cast(Of FolderTreeNode)().ToList()
+            Assert.Equal({"OneDrive ann", "OneDrive bob"}, firstPage.Where(Function(n) n.ddh = SPTreeNodeType.OneDrivePersonalSites).Select(Function(n) n.Text))
+            Assert.Equal(host & "/personal/bob", firstPage.Single(Function(n) n.Text = "OneDrive bob").ddi)
+            Assert.Equal(3, tree.TotalUserCount)
+
+            tree.RefreshNodeChildren(firstPage.Single(Function(n) n.ddh = SPTreeNodeType.DownArrow))
+            Dim secondPage As List(Of FolderTreeNode) = admin.Nodes.Cast(Of FolderTreeNode)().ToList()
+            Assert.Equal({"OneDrive cid"}, secondPage.Where(Function(n) n.ddh = SPTreeNodeType.OneDrivePersonalSites).Select(Function(n) n.Text))
+            Assert.DoesNotContain(secondPage, Function(n) n.ddh = SPTreeNodeType.DownArrow)
+            Assert.Equal(0, CInt(secondPage.Single(Function(n) n.ddh = SPTreeNodeType.UpArrow).Tag))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FilterListView_AddsOnlyTheRowsItsFilterMatches()
+        Using form As New Form(), list As New FilterListView()
+            form.Controls.Add(list)
+            form.Show()
+            list.FilterMode = 0
+            list.FilterText = "BUDGET.xlsx"
+            For Each name As String In {"budget.xlsx", "budget-old.xlsx", "notes.txt"}
+                list.AddItemWithValues(New FolderTreeNode(SPTreeNodeType.File, name, "http://host/docs/" & name, Nothing), New Object() {name})
+            Next
+            Assert.Equal({"budget.xlsx"}, list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        End Using
+    End Sub
+
+End Class
