@@ -1,5 +1,7 @@
+Imports System.Net
 Imports System.Windows.Forms
 Imports App.Lists
+Imports Microsoft.SharePoint.Client
 Imports Microsoft.SharePoint.Client.StandIn
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.SharePoint.Remoting.UI
@@ -7,7 +9,7 @@ Imports Xunit
 
 ''' <summary>
 ''' The other version's site tree and list view (032 App/Lists): the tree pages through the tenant's OneDrive
-''' personal sites below its administration-centre node, and the list view adds only the rows its filter matches.
+''' personal sites below its administration-centre node and opens one to its libraries, and the list view adds only the rows its filter matches.
 ''' </summary>
 Public Class SiteTreePagingTests
     Implements IClassFixture(Of CsomSite)
@@ -22,11 +24,16 @@ Public Class SiteTreePagingTests
     Public Sub SharePointTreeView_PagesThroughPersonalSites()
         Dim host As String = New Uri(_site.SiteUrl).GetLeftPart(UriPartial.Authority)
         For Each name As String In {"ann", "bob", "cid"}
-            SiteStore.EnsureWeb(host & "/personal/" & name, "OneDrive " & name, CsomSite.Domain & "\" & CsomSite.Login, "SPSPERS#10")
+            SiteStore.EnsureWeb(host & "/personal/" & name, "OneDrive " & name, CsomSite.Domain & "\" & name, "SPSPERS#10")
         Next
+        Using context As New ClientContext(host & "/personal/ann")
+            context.Credentials = New NetworkCredential(CsomSite.Login, CsomSite.Password, CsomSite.Domain)
+            context.Web.Lists.Add(New ListCreationInformation With {.Title = "Documents", .TemplateType = 101})
+            context.ExecuteQuery()
+        End Using
         Dim manager As HttpRequestManager = _site.CreateManager()
         manager.Connect(_site.SiteUrl)
-        Using form As New Form(), tree As New SharePointTreeView()
+        Using form As New System.Windows.Forms.Form(), tree As New SharePointTreeView()
             form.Controls.Add(tree)
             form.Show()
             tree.RequestManager = manager
@@ -42,6 +49,13 @@ Public Class SiteTreePagingTests
             Assert.Equal(host & "/personal/bob", firstPage.Single(Function(n) n.Text = "OneDrive bob").ddi)
             Assert.Equal(3, tree.TotalUserCount)
 
+            ' Opening a personal site lists its libraries: the user, no administrator of it, is made one for the
+            ' collection through the administration centre and no longer is afterwards.
+            Dim ann As FolderTreeNode = firstPage.Single(Function(n) n.Text = "OneDrive ann")
+            ann.Expand()
+            Assert.Contains("Documents", ann.Nodes.Cast(Of FolderTreeNode)().Where(Function(n) n.ddh = SPTreeNodeType.Library).Select(Function(n) n.Text))
+            Assert.False(manager.v98S9(host & "/personal/ann", ""))
+
             tree.RefreshNodeChildren(firstPage.Single(Function(n) n.ddh = SPTreeNodeType.DownArrow))
             Dim secondPage As List(Of FolderTreeNode) = admin.Nodes.Cast(Of FolderTreeNode)().ToList()
             Assert.Equal({"OneDrive cid"}, secondPage.Where(Function(n) n.ddh = SPTreeNodeType.OneDrivePersonalSites).Select(Function(n) n.Text))
@@ -52,7 +66,7 @@ Public Class SiteTreePagingTests
 
     <Fact>
     Public Sub FilterListView_AddsOnlyTheRowsItsFilterMatches()
-        Using form As New Form(), list As New FilterListView()
+        Using form As New System.Windows.Forms.Form(), list As New FilterListView()
             form.Controls.Add(list)
             form.Show()
             list.FilterMode = 0

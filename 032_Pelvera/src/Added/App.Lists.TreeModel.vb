@@ -5,6 +5,7 @@
 ' SPWeb, SPList and the results (each handing on to the built member). The project's Import aliases name the rest.
 Imports Microsoft.SharePoint.Client
 Imports Pelvera.SharePoint.Remoting.RequestManagement
+Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.UI
 
 Namespace App.Lists
@@ -67,9 +68,8 @@ Namespace App.Lists
             SetImageInfo(nodeType)
         End Sub
 
-        Public Sub QX183(ByVal imageIndex As Integer, ByVal selectedImageIndex As Integer)
-            Me.ImageIndex = imageIndex
-            Me.SelectedImageIndex = If(selectedImageIndex < 0, imageIndex, selectedImageIndex)
+        Public Sub QX183(ByVal templateId As Integer, ByVal configuration As Integer)
+            SetImageInfo(templateId, configuration)
         End Sub
 
     End Class
@@ -96,6 +96,32 @@ Namespace App.Lists
             Next
         End Sub
 
+        ''' <summary>The list collector's result handler (CollectListWithXmlResult hands each list's schema element): each list
+        ''' becomes a Library node under the web's node, with the Search placeholder when folders may still load.</summary>
+        Partial Private Class ListXmlCollector
+
+            Public Sub OnCollect(ByVal result As RequestResult) Implements IListCollectRequest.OnCollect
+                Dim list As System.Xml.XmlNode = CType(result, ListRequestResultEx).ListXmlNode
+                Dim rootFolder As System.Xml.XmlAttribute = list.Attributes("RootFolder")
+                _processed += 1
+                _title = list.Attributes("Title").Value
+                _listGuid = New Guid(list.Attributes("ID").Value)
+                _currentNode = New FolderTreeNode(SPTreeNodeType.Library, _title, _listGuid, _parentNode.ddi, Nothing, If(rootFolder Is Nothing, "/", rootFolder.Value), "/")
+                _currentNode.QX183(CInt(list.Attributes("ServerTemplate").Value), -1)
+                If _tree.MaxLoadLevel > SPTreeNodeType.Library Then
+                    _currentNode.Nodes.Add(New FolderTreeNode(SPTreeNodeType.Search, SharePointDefinition.ResourceStrings.fli(), CType(Nothing, List(Of String))))
+                End If
+                _tree.Invoke(New AddChildDelegate(AddressOf _parentNode.Nodes.Add), _currentNode)
+                If _tree.IsDetailViewLinked Then
+                    _tree.DetailView.AddItem(_currentNode)
+                End If
+            End Sub
+
+            Public Sub OnInventoryCollectRequest(ByVal result As RequestResult) Implements IListCollectRequest.OnInventoryCollectRequest
+            End Sub
+
+        End Class
+
     End Class
 
     Public Delegate Sub PagingUpdateDelegate()
@@ -111,15 +137,16 @@ Namespace App.Lists
     End Interface
 
     Public Interface IListCollector
-        Inherits IRequest
-        ReadOnly Property CollectLibrariesOnly As Boolean
+        Inherits IListCollectRequest
         ReadOnly Property CancellationToken As System.Threading.CancellationToken
         Sub OnPrepareCollect(ByVal index As Integer)
         Sub OnEndCollect()
     End Interface
 
+    ''' <summary>The folder collector's contract: it holds no OnCollect and its ViewQuery is the copy's ConnectionSettings, so
+    ''' it is no IListItemCollectRequest and the request manager does not take it.</summary>
     Public Interface ICollectListener
-        Inherits IRequest
+        ReadOnly Property Url As String
         ReadOnly Property RelativeUrl As String
         ReadOnly Property ListGuid As Guid
         ReadOnly Property ViewGuid As Guid
@@ -340,7 +367,7 @@ Namespace Pelvera.SharePoint.Remoting
 
         Public ReadOnly Property ParentWebUrl As String
             Get
-                Return Title
+                Return WebUrl
             End Get
         End Property
 
@@ -352,7 +379,7 @@ Namespace Pelvera.SharePoint.Remoting
 
         Public ReadOnly Property RootUrl As String
             Get
-                Return DefaultViewUrl
+                Return ServerRelativeUrl
             End Get
         End Property
 
