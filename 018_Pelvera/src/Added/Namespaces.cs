@@ -364,3 +364,8 @@ namespace Pelvera.SharePoint.Remoting.DMS { }
 namespace Pelvera.SharePoint.Remoting.Console { }
 namespace Pelvera.SharePoint.Share { }
 namespace Pelvera.SharePoint.ContentObjectModel { }
+// MetadataImporter.7 (built as TaskRunnerCore's list permission and role steps) imports the renamed copy's client, sign-in
+// and role model namespaces; its role and member types are 032's (PermissionEntry, PrincipalMember: csproj aliases).
+namespace Pelvera.XPlica.Client { }
+namespace AuthModels { }
+namespace RoleModels { }

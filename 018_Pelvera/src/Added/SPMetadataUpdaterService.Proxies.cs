@@ -192,6 +192,10 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         }
 
         [SoapHeader("SPMetadataFetcherHeaderValue")]
+        [SoapDocumentMethod(Ns + "BreakRoleInheritanceOfList", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public void BreakRoleInheritanceOfList(string listUrl, int memberId, string userGroupExistance, string[] roles) { Invoke("BreakRoleInheritanceOfList", new object[] { listUrl, memberId, userGroupExistance, roles }); }
+
+        [SoapHeader("SPMetadataFetcherHeaderValue")]
         [SoapDocumentMethod(Ns + "BreakRoleInheritanceOfListItem", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public void BreakRoleInheritanceOfListItem(string itemUrl, int memberId, string userGroupExistance, string[] roles) { Invoke("BreakRoleInheritanceOfListItem", new object[] { itemUrl, memberId, userGroupExistance, roles }); }
 

@@ -12,10 +12,11 @@ using Pelvera.Windows.Application;
 using AuthModels;
 using Logging;
 using RoleModels;
+using App.Migration;
 
-namespace App.Migration
+namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
-    public partial class MetadataImporter : RemoteRequestBase, Contracts.IExportHost
+    public partial class TaskRunnerCore
     {
         #region Method for ListRoles
         /// <summary>

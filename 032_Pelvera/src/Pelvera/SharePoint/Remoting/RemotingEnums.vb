@@ -398,6 +398,9 @@ Namespace Pelvera.SharePoint.Remoting
         ' its version number and as the 64-bit servers the server-service client (the runner's x64 updater) runs on, 2007 as
         ' the 32-bit ones; 2016, which no server this model connects to reports; and a file system source (no server at all).
         SPVersionFamily14 = SharePoint2010
+        ' ... and MetadataImporter.7 (018's list permission step): the first family the client object model reads, and 2007.
+        SP2010CSOM = SharePoint2010
+        MOSS = SharePoint2007
         X64 = SharePoint2010
         X86 = SharePoint2007
         SharePoint2016 = 8
