@@ -12,10 +12,9 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Namespace AppHost
 
     ''' <summary>
-    ''' The site addresses the user opened before (the URL history). The reader of that history is 032's
-    ''' App.Caching.UrlValidator.ListCachedUrls, which is out of 032's build (its file also holds ParsedEntry, whose
-    ''' source type `di` no file declares); until it is built the history holds no address, so the site box offers no
-    ''' completion.
+    ''' The site addresses the user opened before (the URL history). The reader of that history is the WinINet cache
+    ''' walk (035's IEHistory.GetHistory; 032's UrlValidator.vb holds its repeat, UrlCacheHelper, out of the build), a
+    ''' Windows DLL that doesn't load here: the history holds no address, so the site box offers no completion.
     ''' </summary>
     Public NotInheritable Class SiteHistory
 
