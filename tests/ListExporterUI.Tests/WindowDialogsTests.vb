@@ -31,4 +31,36 @@ Public Class WindowDialogsTests
         Assert.EndsWith(Pelvera.Windows.Application.Usage.Product.ShortName, title)
     End Sub
 
+    <Fact>
+    Public Sub CleanupHistoryOpensTheRetentionWindowWhoseCleanupWantsANumberOfRuns()
+        Dim enabledBefore As Boolean = True
+        Dim enabledAfter As Boolean = False
+        Using window As New App.TaskTree.MainForm()
+            TaskManagerDialogTests.ClickAndAnswer(Of App.Retention.RetentionCleanupForm)(window.CleanupHistoryMenuItem,
+                Sub(cleanup)
+                    cleanup.txtRetainByRuns.Text = ""
+                    enabledBefore = cleanup.cmdCleanup.Enabled
+                    cleanup.txtRetainByRuns.Text = "3"
+                    enabledAfter = cleanup.cmdCleanup.Enabled
+                    cleanup.Close()
+                End Sub)
+        End Using
+        Assert.False(enabledBefore)
+        Assert.True(enabledAfter)
+    End Sub
+
+    <Fact>
+    Public Sub HelpContentsWithoutItsHelpFileSaysSo()
+        Dim caption As String = Nothing
+        Using window As New App.TaskTree.MainForm()
+            ' The window is not shown: the one visible form is the message the command shows.
+            TaskManagerDialogTests.ClickAndAnswer(Of Form)(window.ContentsMenuItem,
+                Sub(message)
+                    caption = message.Text
+                    message.Close()
+                End Sub)
+        End Using
+        Assert.Equal(Pelvera.Windows.Application.Usage.Product.Name, caption)
+    End Sub
+
 End Class

@@ -73,6 +73,14 @@ Namespace Forms
             End Try
         End Sub
 
+        ''' <summary>Tasks › "Cleanup Task History" (field runButton; no handler named it): the run history's retention
+        ''' window, as the task manager's Cleanup History opens it.</summary>
+        Private Sub ShowCleanupHistoryDialog(ByVal sender As Object, ByVal e As EventArgs) Handles runButton.Click
+            Using cleanup As New Retention.RetentionCleanupForm()
+                cleanup.ShowDialog(Me)
+            End Using
+        End Sub
+
         ''' <summary>
         ''' Run Task (Tasks › Run Task, the tool bar's Run): the selected task runs in its task runner (TaskRunCommand),
         ''' tracked under the task's name until it exits (HandleProcessExited).

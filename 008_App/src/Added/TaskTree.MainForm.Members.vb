@@ -135,6 +135,14 @@ Namespace TaskTree
             TaskHistoryGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
         End Sub
 
+        ''' <summary>Tools › Cleanup History and the tool bar's Cleanup History (no handler named them): the run history's
+        ''' retention window, Retention.RetentionCleanupForm, which nothing else opens.</summary>
+        Private Sub ShowCleanupHistoryDialog(ByVal sender As Object, ByVal e As EventArgs) Handles CleanupHistoryMenuItem.Click, CleanupHistoryButton.Click
+            Using cleanup As New Retention.RetentionCleanupForm()
+                cleanup.ShowDialog(Me)
+            End Using
+        End Sub
+
         ''' <summary>A task-state menu item sets the state shown for the selected task.</summary>
         Private Sub OnTaskStateMenuItemClick(ByVal sender As Object, ByVal e As EventArgs)
             Dim item As ToolStripMenuItem = CType(sender, ToolStripMenuItem)

@@ -452,7 +452,7 @@ Namespace Forms
 
         End Sub
 
-        Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
 
             ' The install folder is read before the banner and refresh and compared afterwards.
             ' The task list is reloaded only when the folder changed in between.

@@ -389,7 +389,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ShowEditDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewTaskToolStripMenuItem.Click, EditTaskToolStripMenuItem.Click, MainToolStripButton_CopyTask.Click, exportButton.Click, NewToolStripMenuItem1.Click, startButton.Click, scheduleMenuItem.Click
+    Private Sub ShowEditDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewTaskToolStripMenuItem.Click, EditTaskToolStripMenuItem.Click, MainToolStripButton_CopyTask.Click, exportButton.Click, NewToolStripMenuItem1.Click, startButton.Click, scheduleMenuItem.Click, ScheduleTaskToolStripMenuItem.Click
         Dim isNew As Boolean = sender Is NewTaskToolStripMenuItem OrElse sender Is MainToolStripButton_CopyTask OrElse sender Is NewToolStripMenuItem1
         If Not isNew Then LoadSelectedTask()
         Dim frmEdit = TaskWizardCommand.Create(If(isNew, String.Empty, TaskName), If(isNew, String.Empty, TaskType))

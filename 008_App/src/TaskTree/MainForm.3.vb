@@ -370,7 +370,7 @@ Partial Public Class MainForm
     DirectoryUsageLog(ResourceStrings.ActionThirteenCommand(), ResourceStrings.ActionThirteenArgument())
   End Sub
 
-  Private Sub OnHelpClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub OnHelpClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContentsMenuItem.Click
     Dim helpFilePath As String = System.Windows.Forms.Application.StartupPath & ResourceStrings.HelpFileName()
     OnProcessStatusUpdate("")
     If File.Exists(helpFilePath) Then
@@ -380,7 +380,7 @@ Partial Public Class MainForm
     End If
   End Sub
 
-  Private Sub OnFormLoad(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub OnFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
     ' The data folder is read before the theme and refresh run. The tree reloads only if the
     ' folder differs afterwards, compared without regard to case.
     Dim dataFolder As String = AppPaths.DataFolder()
