@@ -591,7 +591,7 @@ Namespace App.Export.Forms
 
         End Sub
 
-        Private Sub ItemsToImportGrid_CellClick(sender As Object, e As DataGridViewCellEventArgs)
+        Private Sub ItemsToImportGrid_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles ItemsToImportGrid.CellClick
 
             Try
                 'Enable the remove button.
