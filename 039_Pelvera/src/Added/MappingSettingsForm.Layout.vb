@@ -24,12 +24,8 @@ Partial Class MappingSettingsForm
     Friend WithEvents BcsTabPage As System.Windows.Forms.TabPage
     Friend WithEvents DefaultTabPage As System.Windows.Forms.TabPage
     Friend WithEvents NavigationTreeView As System.Windows.Forms.TreeView
-    Friend WithEvents listMappedColumns As System.Windows.Forms.ListView
     Friend WithEvents MetadataListView As System.Windows.Forms.ListView
-    Friend WithEvents SettingsListView As System.Windows.Forms.ListView
-    Friend WithEvents MetadataValuesLstVw As System.Windows.Forms.ListView
     Friend WithEvents OverviewListView As System.Windows.Forms.ListView
-    Friend WithEvents olvMapColumns As System.Windows.Forms.ListView
     Friend WithEvents listsListView As System.Windows.Forms.ListView
     Friend WithEvents mappingGrid As System.Windows.Forms.DataGridView
     Friend WithEvents listMappingGrid As System.Windows.Forms.DataGridView
@@ -115,6 +111,27 @@ Partial Class MappingSettingsForm
             Return NavigationTreeView
         End Get
     End Property
+    ' The template's column list (its standard rows, then the mapped columns in group 2) under the names other halves use.
+    Private ReadOnly Property SettingsListView As System.Windows.Forms.ListView
+        Get
+            Return MetadataListView
+        End Get
+    End Property
+    Private ReadOnly Property listMappedColumns As System.Windows.Forms.ListView
+        Get
+            Return MetadataListView
+        End Get
+    End Property
+    Private ReadOnly Property MetadataValuesLstVw As System.Windows.Forms.ListView
+        Get
+            Return MetadataListView
+        End Get
+    End Property
+    Private ReadOnly Property olvMapColumns As System.Windows.Forms.ListView
+        Get
+            Return MetadataListView
+        End Get
+    End Property
     Private ReadOnly Property MainTabControl As System.Windows.Forms.TabControl
         Get
             Return SettingsTabControl
@@ -156,12 +173,8 @@ Partial Class MappingSettingsForm
         Me.BcsTabPage = New System.Windows.Forms.TabPage()
         Me.DefaultTabPage = New System.Windows.Forms.TabPage()
         Me.NavigationTreeView = New System.Windows.Forms.TreeView()
-        Me.listMappedColumns = New System.Windows.Forms.ListView()
         Me.MetadataListView = New System.Windows.Forms.ListView()
-        Me.SettingsListView = New System.Windows.Forms.ListView()
-        Me.MetadataValuesLstVw = New System.Windows.Forms.ListView()
         Me.OverviewListView = New System.Windows.Forms.ListView()
-        Me.olvMapColumns = New System.Windows.Forms.ListView()
         Me.listsListView = New System.Windows.Forms.ListView()
         Me.mappingGrid = New System.Windows.Forms.DataGridView()
         Me.listMappingGrid = New System.Windows.Forms.DataGridView()
@@ -275,12 +288,8 @@ Partial Class MappingSettingsForm
         Me.BcsTabPage.Name = "BcsTabPage"
         Me.DefaultTabPage.Name = "DefaultTabPage"
         Me.NavigationTreeView.Name = "NavigationTreeView"
-        Me.listMappedColumns.Name = "listMappedColumns"
         Me.MetadataListView.Name = "MetadataListView"
-        Me.SettingsListView.Name = "SettingsListView"
-        Me.MetadataValuesLstVw.Name = "MetadataValuesLstVw"
         Me.OverviewListView.Name = "OverviewListView"
-        Me.olvMapColumns.Name = "olvMapColumns"
         Me.listsListView.Name = "listsListView"
         Me.mappingGrid.Name = "mappingGrid"
         Me.listMappingGrid.Name = "listMappingGrid"
@@ -432,11 +441,9 @@ Partial Class MappingSettingsForm
         Me.PropertiesGrid.Dock = System.Windows.Forms.DockStyle.Fill
         Me.mappingGrid.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ItemsGrid.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.olvMapColumns.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SecondContentHostPanel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.mappingGrid.Visible = False
         Me.ItemsGrid.Visible = False
-        Me.olvMapColumns.Visible = False
         Me.SecondContentHostPanel.Visible = False
         ' the lists, boxes and panels the other halves declare: a second row of the default page (the site browser,
         ' which the code only refreshes, is left unplaced)
@@ -467,7 +474,7 @@ Partial Class MappingSettingsForm
         Me.ListComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ModeComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.SourceListView, Me.TargetListView, Me.DetailTextBox, Me.SearchTextBox, Me.FilterTextBox, Me.UrlTextBox, Me.PasswordTextBox, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel, Me.ButtonPanel, Me.ListPanel, Me.SiteComboBox, Me.ListComboBox, Me.ModeComboBox})
-        Me.DefaultTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.PropertiesGrid, Me.mappingGrid, Me.ItemsGrid, Me.olvMapColumns, Me.SecondContentHostPanel, Me.DefaultTabPageRow, Me.ExtrasRow, Me.MainToolStrip2})
+        Me.DefaultTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.PropertiesGrid, Me.mappingGrid, Me.ItemsGrid, Me.SecondContentHostPanel, Me.DefaultTabPageRow, Me.ExtrasRow, Me.MainToolStrip2})
         Me.MappingTabPage.Text = "Mapping"
         Me.MappingTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.MappingTabPageRow.AutoSize = True
@@ -480,10 +487,7 @@ Partial Class MappingSettingsForm
         Me.btnRemoveEntry.AutoSize = True
         Me.btnRemoveEntry.Text = "btnRemoveEntry"
         Me.MappingTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.MappingAddButton, Me.MappingRemoveButton, Me.btnEditEntry, Me.btnRemoveEntry})
-        Me.SettingsListView.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.listMappedColumns.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.listMappedColumns.Visible = False
-        Me.MappingTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.SettingsListView, Me.listMappedColumns, Me.MappingTabPageRow})
+        Me.MappingTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.MetadataListView, Me.MappingTabPageRow})
         Me.BcsTabPage.Text = "Bcs"
         Me.BcsTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.BcsTabPageRow.AutoSize = True
@@ -508,9 +512,7 @@ Partial Class MappingSettingsForm
         Me.SettingsTabRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.SettingsTabRow.AutoSize = True
         Me.MetadataListView.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.MetadataValuesLstVw.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.MetadataValuesLstVw.Visible = False
-        Me.SettingsTab.Controls.AddRange(New System.Windows.Forms.Control() {Me.MetadataListView, Me.MetadataValuesLstVw, Me.SettingsTabRow})
+        Me.SettingsTab.Controls.AddRange(New System.Windows.Forms.Control() {Me.SettingsTabRow})
         Me.ColumnStoreTabPage.Text = "ColumnStore"
         Me.ColumnStoreTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.ColumnStoreTabPageRow.AutoSize = True
@@ -583,24 +585,12 @@ Partial Class MappingSettingsForm
         ' the lists' views
         '
         ' (the code files items into the lists' groups by position, up to the sixth: six groups each)
-        Me.listMappedColumns.View = System.Windows.Forms.View.Details
-        Me.listMappedColumns.FullRowSelect = True
-        Me.listMappedColumns.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         Me.MetadataListView.View = System.Windows.Forms.View.Details
         Me.MetadataListView.FullRowSelect = True
         Me.MetadataListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
-        Me.SettingsListView.View = System.Windows.Forms.View.Details
-        Me.SettingsListView.FullRowSelect = True
-        Me.SettingsListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
-        Me.MetadataValuesLstVw.View = System.Windows.Forms.View.Details
-        Me.MetadataValuesLstVw.FullRowSelect = True
-        Me.MetadataValuesLstVw.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         Me.OverviewListView.View = System.Windows.Forms.View.Details
         Me.OverviewListView.FullRowSelect = True
         Me.OverviewListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
-        Me.olvMapColumns.View = System.Windows.Forms.View.Details
-        Me.olvMapColumns.FullRowSelect = True
-        Me.olvMapColumns.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
         Me.listsListView.View = System.Windows.Forms.View.Details
         Me.listsListView.FullRowSelect = True
         Me.listsListView.Groups.AddRange(New System.Windows.Forms.ListViewGroup() {New System.Windows.Forms.ListViewGroup("1"), New System.Windows.Forms.ListViewGroup("2"), New System.Windows.Forms.ListViewGroup("3"), New System.Windows.Forms.ListViewGroup("4"), New System.Windows.Forms.ListViewGroup("5"), New System.Windows.Forms.ListViewGroup("6")})
@@ -645,11 +635,13 @@ Partial Class MappingSettingsForm
         AddHandler Me.AddNodeButton.Click, AddressOf Me.OnAddItemClicked
         AddHandler Me.EditNodeButton.Click, AddressOf Me.SaveSelectedNode
         AddHandler Me.DeleteNodeButton.Click, AddressOf Me.OnDeleteNodeClick
+        AddHandler Me.MappingAddButton.Click, AddressOf Me.OpenOptionsDialog
+        AddHandler Me.MappingRemoveButton.Click, AddressOf Me.OnResetClick
         AddHandler Me.btnSaveEntry.Click, AddressOf Me.OnSaveEntryClick
         AddHandler Me.btnEditEntry.Click, AddressOf Me.OnEditClick
         AddHandler Me.btnRemoveEntry.Click, AddressOf Me.OnResetClick
-        AddHandler Me.SettingsListView.MouseDoubleClick, AddressOf Me.OnGroupMouseClick
-        AddHandler Me.SettingsListView.KeyDown, AddressOf Me.OnKeyDown
+        AddHandler Me.MetadataListView.MouseDoubleClick, AddressOf Me.OnGroupMouseClick
+        AddHandler Me.MetadataListView.KeyDown, AddressOf Me.OnKeyDown
     End Sub
 
 End Class

@@ -67,9 +67,22 @@ Namespace ActivityLogExport
         Private Const mappingNodeSelectedImage As Integer = 3
 
         ' The templates being edited (part 035's stores).
-        Private MetadataDefaults As MappingSettings
         Private currentMappingSettings As MappingSettings
-        Private columnMapping As MappingSettings
+        ' The same template under the names the load (currentMappingSettings), the save (columnMapping) and the
+        ' metadata rows (MetadataDefaults) use.
+        Private Property columnMapping As MappingSettings
+            Get
+                Return currentMappingSettings
+            End Get
+            Set(ByVal value As MappingSettings)
+                currentMappingSettings = value
+            End Set
+        End Property
+        Private ReadOnly Property MetadataDefaults As MappingSettings
+            Get
+                Return currentMappingSettings
+            End Get
+        End Property
         Private columns As List(Of MappingColumns)
         Private userMapping As UserMappingSettings
         Private userMappings As UserMappingSettings

@@ -1,0 +1,88 @@
+Imports System.IO
+Imports System.Windows.Forms
+
+' Job 5 of the migrator UI (039), the mapping templates window (ActivityLogExport.MappingSettingsForm) from the publish
+' wizard's mapping templates page (start → wizard → page → edit templates): a column mapping template picked in the tree
+' shows its column list on the mapping page; Add opens the column mapping dialog (ColumnMappingForm), whose Set hands the
+' mapping to the window's list; Save writes it into the template. The window lists the saved templates through its
+' reporter under hidden key names (none is listed here), so the test puts the saved template's node in as that listing would.
+Public Class MappingSettingsFormTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "MigratorUI.Tests", Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", _folder)
+        Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", _folder)
+        Pelvera.Windows.Application.Logging.ErrorLog.CreateErrorLogWriter(Pelvera.Windows.Application.Logging.LogFileType.Text).ErrorLogPath = Path.GetTempPath()
+    End Sub
+
+    <Fact>
+    Public Sub AddedColumnMappingIsListedAndSavedIntoTheTemplate()
+        Pelvera.XPlica.MappingSettings.CreateInstance("Contoso columns", False).Save()
+        Dim standardRows As Integer = -1
+        Dim listed As New List(Of String)
+        ' The column mapping dialog is modal inside the window: a timer of its own works it.
+        Dim dialogTimer As New Timer With {.Interval = 200}
+        AddHandler dialogTimer.Tick, Sub()
+                                         Dim dialog As ActivityLogExport.ColumnMappingForm = Application.OpenForms.OfType(Of ActivityLogExport.ColumnMappingForm)().SingleOrDefault()
+                                         If dialog Is Nothing Then Return
+                                         dialogTimer.Stop()
+                                         Try
+                                             dialog.CboDestination.Text = "Department"
+                                             dialog.CboMetadataSource.Text = "Dept"
+                                             dialog.SetValueButton.PerformClick()
+                                         Finally
+                                             dialog.Close()
+                                         End Try
+                                     End Sub
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             window.NavigationTreeView.Nodes(3).Nodes.Add("Contoso columns", "Contoso columns")
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(3).Nodes(0)
+                                             Dim list As ListView = window.SettingsTabControl.TabPages(0).Controls.OfType(Of ListView)().Single()
+                                             standardRows = list.Items.Count
+                                             dialogTimer.Start()
+                                             window.MappingAddButton.PerformClick()
+                                             listed.AddRange(list.Groups(2).Items.Cast(Of ListViewItem)().Select(Function(item) item.Text & "=" & item.SubItems(2).Text))
+                                             window.EditNodeButton.PerformClick()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim wizard As TaskWizards.TaskWizardForm = Application.OpenForms.OfType(Of TaskWizards.TaskWizardForm)().Single()
+                                   Try
+                                       CType(wizard.Navigator, Pelvera.Windows.Application.UI.INavigator).ActivateView(ExportWizard.Strings2.MigrateSummaryForm())
+                                       windowTimer.Start()
+                                       DirectCast(wizard.Controls.Find(ExportWizard.Strings2.fys(), True)(0), Button).PerformClick()
+                                   Finally
+                                       wizard.DialogResult = DialogResult.Abort
+                                   End Try
+                               End Sub
+        timer.Start()
+        ListUpdater.Startup.Run({"publish", "MappingWindow", "Default"})
+        timer.Dispose()
+        windowTimer.Dispose()
+        dialogTimer.Dispose()
+
+        Assert.Equal(14, standardRows)
+        Assert.Equal({"Department=Dept"}, listed)
+        Dim saved As Pelvera.XPlica.MappingSettings = Pelvera.XPlica.MappingSettings.Retrieve("Contoso columns")
+        Dim column As Pelvera.XPlica.MappingColumns = saved.ColumnMapping.columns.Single()
+        Assert.Equal("Department", column.Destination)
+        Assert.Equal("Dept", column.Source)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
+        If Directory.Exists(_folder) Then Directory.Delete(_folder, True)
+    End Sub
+
+End Class
