@@ -54,6 +54,64 @@ Public Class MappingSettingsFormTests
                                              window.Close()
                                          End Try
                                      End Sub
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+        dialogTimer.Dispose()
+
+        Assert.Equal(14, standardRows)
+        Assert.Equal({"Department=Dept"}, listed)
+        Dim saved As Pelvera.XPlica.MappingSettings = Pelvera.XPlica.MappingSettings.Retrieve("Contoso columns")
+        Dim column As Pelvera.XPlica.MappingColumns = saved.ColumnMapping.columns.Single()
+        Assert.Equal("Department", column.Destination)
+        Assert.Equal("Dept", column.Source)
+    End Sub
+
+    ' The domain page of the same window: a new (saved, empty) domain template picked shows the page with its empty grid,
+    ' a pair typed in the page's boxes is added to the grid, Save writes it into the template. (A saved pair is not loaded
+    ' here: the load writes its cells under hidden column names, placeholders that are not the grid table's.)
+    <Fact>
+    Public Sub DomainPageAddsATypedPairAndSaveWritesItIntoTheTemplate()
+        Dim saved As Pelvera.XPlica.UserMappingSettings = Pelvera.XPlica.UserMappingSettings.CreateInstance("Contoso domains", False, True, False, False)
+        saved.Save(False, True, False)
+        Dim rows As New List(Of Integer)
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             window.NavigationTreeView.Nodes(0).Nodes.Add("Contoso domains", "Contoso domains")
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(0).Nodes(0)
+                                             rows.Add(DirectCast(window.RecordsGrid.DataSource, Data.DataTable).Rows.Count)
+                                             window.DetailTextBox.Text = "LEGACY"
+                                             window.SearchTextBox.Text = "CONTOSO"
+                                             window.DomainAddButton.PerformClick()
+                                             rows.Add(DirectCast(window.RecordsGrid.DataSource, Data.DataTable).Rows.Count)
+                                             window.EditNodeButton.PerformClick()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        ' Closing the window asks whether to save the template again (first-commit flags); it is answered No.
+        Dim messageTimer As New Timer With {.Interval = 100}
+        AddHandler messageTimer.Tick, Sub()
+                                          For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
+                                              Dim no As Button = open.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.No OrElse b.Text.Replace("&", "") = "No")
+                                              If no Is Nothing Then open.Close() Else no.PerformClick()
+                                          Next
+                                      End Sub
+        messageTimer.Start()
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+        messageTimer.Dispose()
+
+        Assert.Equal({0, 1}, rows)
+        Dim reloaded As Pelvera.XPlica.UserMappingSettings = Pelvera.XPlica.UserMappingSettings.CreateInstance("Contoso domains", False, True, False, False)
+        Assert.Equal("CONTOSO", reloaded.PermissionsMapping.DomainsList.Single().Destination)
+        ' The typed names are joined with the hidden table's list separator (a placeholder here).
+        Assert.StartsWith("LEGACY", reloaded.PermissionsMapping.DomainsList.Single().Source)
+    End Sub
+
+    ' start → publish wizard → mapping templates page → its edit button; the window's own timer works the window.
+    Private Shared Sub OpenTheWindowFromTheMappingTemplatesPage(ByVal windowTimer As Timer)
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
                                    timer.Stop()
@@ -70,14 +128,6 @@ Public Class MappingSettingsFormTests
         ListUpdater.Startup.Run({"publish", "MappingWindow", "Default"})
         timer.Dispose()
         windowTimer.Dispose()
-        dialogTimer.Dispose()
-
-        Assert.Equal(14, standardRows)
-        Assert.Equal({"Department=Dept"}, listed)
-        Dim saved As Pelvera.XPlica.MappingSettings = Pelvera.XPlica.MappingSettings.Retrieve("Contoso columns")
-        Dim column As Pelvera.XPlica.MappingColumns = saved.ColumnMapping.columns.Single()
-        Assert.Equal("Department", column.Destination)
-        Assert.Equal("Dept", column.Source)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -80,6 +80,14 @@ Partial Class MappingSettingsForm
     Friend WithEvents SecondContentHostPanel As System.Windows.Forms.Panel
     Friend WithEvents NodeButtonsPanel As System.Windows.Forms.Panel
     Friend WithEvents DomainTabPageRow As System.Windows.Forms.FlowLayoutPanel
+    ' The domain and user pages' add, remove and clear buttons (their handlers SaveEntry, RemoveSelectedRow2,
+    ' ClearAllRows3 and SaveEntryFromInputs, RemoveSelectedRow, ClearAllRows; no half names the buttons).
+    Friend WithEvents DomainAddButton As System.Windows.Forms.Button
+    Friend WithEvents DomainRemoveButton As System.Windows.Forms.Button
+    Friend WithEvents DomainClearButton As System.Windows.Forms.Button
+    Friend WithEvents UserAddButton As System.Windows.Forms.Button
+    Friend WithEvents UserRemoveButton As System.Windows.Forms.Button
+    Friend WithEvents UserClearButton As System.Windows.Forms.Button
     Friend WithEvents UserTabPageRow As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents DefaultTabPageRow As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents MappingTabPageRow As System.Windows.Forms.FlowLayoutPanel
@@ -229,6 +237,12 @@ Partial Class MappingSettingsForm
         Me.SecondContentHostPanel = New System.Windows.Forms.Panel()
         Me.NodeButtonsPanel = New System.Windows.Forms.Panel()
         Me.DomainTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
+        Me.DomainAddButton = New System.Windows.Forms.Button With {.Name = "DomainAddButton", .Text = "DomainAddButton", .AutoSize = True}
+        Me.DomainRemoveButton = New System.Windows.Forms.Button With {.Name = "DomainRemoveButton", .Text = "DomainRemoveButton", .AutoSize = True}
+        Me.DomainClearButton = New System.Windows.Forms.Button With {.Name = "DomainClearButton", .Text = "DomainClearButton", .AutoSize = True}
+        Me.UserAddButton = New System.Windows.Forms.Button With {.Name = "UserAddButton", .Text = "UserAddButton", .AutoSize = True}
+        Me.UserRemoveButton = New System.Windows.Forms.Button With {.Name = "UserRemoveButton", .Text = "UserRemoveButton", .AutoSize = True}
+        Me.UserClearButton = New System.Windows.Forms.Button With {.Name = "UserClearButton", .Text = "UserClearButton", .AutoSize = True}
         Me.UserTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
         Me.DefaultTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
         Me.MappingTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
@@ -416,11 +430,13 @@ Partial Class MappingSettingsForm
         Me.DomainTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.DomainTabPageRow.AutoSize = True
         Me.RecordsGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.DomainTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.DetailTextBox, Me.SearchTextBox, Me.DomainAddButton, Me.DomainRemoveButton, Me.DomainClearButton})
         Me.DomainTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.RecordsGrid, Me.DomainTabPageRow})
         Me.UserTabPage.Text = "User"
         Me.UserTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.UserTabPageRow.AutoSize = True
         Me.EditableGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.UserTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ModeComboBox, Me.FilterTextBox, Me.UserAddButton, Me.UserRemoveButton, Me.UserClearButton})
         Me.UserTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.EditableGrid, Me.UserTabPageRow})
         Me.DefaultTabPage.Text = "Default"
         Me.DefaultTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
@@ -473,7 +489,7 @@ Partial Class MappingSettingsForm
         Me.SiteComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ListComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ModeComboBox.Size = New System.Drawing.Size(160, 23)
-        Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.SourceListView, Me.TargetListView, Me.DetailTextBox, Me.SearchTextBox, Me.FilterTextBox, Me.UrlTextBox, Me.PasswordTextBox, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel, Me.ButtonPanel, Me.ListPanel, Me.SiteComboBox, Me.ListComboBox, Me.ModeComboBox})
+        Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.SourceListView, Me.TargetListView, Me.UrlTextBox, Me.PasswordTextBox, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel, Me.ButtonPanel, Me.ListPanel, Me.SiteComboBox, Me.ListComboBox})
         Me.DefaultTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.PropertiesGrid, Me.mappingGrid, Me.ItemsGrid, Me.SecondContentHostPanel, Me.DefaultTabPageRow, Me.ExtrasRow, Me.MainToolStrip2})
         Me.MappingTabPage.Text = "Mapping"
         Me.MappingTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
@@ -637,6 +653,12 @@ Partial Class MappingSettingsForm
         AddHandler Me.DeleteNodeButton.Click, AddressOf Me.OnDeleteNodeClick
         AddHandler Me.MappingAddButton.Click, AddressOf Me.OpenOptionsDialog
         AddHandler Me.MappingRemoveButton.Click, AddressOf Me.OnResetClick
+        AddHandler Me.DomainAddButton.Click, AddressOf Me.SaveEntry
+        AddHandler Me.DomainRemoveButton.Click, AddressOf Me.RemoveSelectedRow2
+        AddHandler Me.DomainClearButton.Click, AddressOf Me.ClearAllRows3
+        AddHandler Me.UserAddButton.Click, AddressOf Me.SaveEntryFromInputs
+        AddHandler Me.UserRemoveButton.Click, AddressOf Me.RemoveSelectedRow
+        AddHandler Me.UserClearButton.Click, AddressOf Me.ClearAllRows
         AddHandler Me.btnSaveEntry.Click, AddressOf Me.OnSaveEntryClick
         AddHandler Me.btnEditEntry.Click, AddressOf Me.OnEditClick
         AddHandler Me.btnRemoveEntry.Click, AddressOf Me.OnResetClick

@@ -100,20 +100,52 @@ Namespace ActivityLogExport
 
         ' The grids' tables.
         Private itemTable As DataTable
-        Private mappingTable As New DataTable
-        Private singleReportMapingTable As New DataTable
         Private listMappingTable As New DataTable
         Private templateTable As New DataTable
         Private permissionTable As New DataTable
-        Private userTable As New DataTable
-        Private domainTable As New DataTable
         Private columnRowTable As New DataTable
         Private columnOptionTable As New DataTable
         Private columnOptionsTable As New DataTable
         Private dtObjectsList As New DataTable
         Private filterTable As New DataTable
-        Private dmView As New DataTable
-        Private suView As New DataTable
+        ' The domain page's table (its grid's, keyed on the target) and the user page's (keyed on the source) under
+        ' the names the load, the add and the save use.
+        Private ReadOnly Property mappingTable As DataTable
+            Get
+                Return sourceTable
+            End Get
+        End Property
+        Private ReadOnly Property domainTable As DataTable
+            Get
+                Return sourceTable
+            End Get
+        End Property
+        Private Property dmView As DataTable
+            Get
+                Return sourceTable
+            End Get
+            Set(ByVal value As DataTable)
+                sourceTable = value
+            End Set
+        End Property
+        Private ReadOnly Property singleReportMapingTable As DataTable
+            Get
+                Return targetTable
+            End Get
+        End Property
+        Private ReadOnly Property userTable As DataTable
+            Get
+                Return targetTable
+            End Get
+        End Property
+        Private Property suView As DataTable
+            Get
+                Return targetTable
+            End Get
+            Set(ByVal value As DataTable)
+                targetTable = value
+            End Set
+        End Property
         Private spView As New DataTable
         Private currentColumnRow As DataRow
         Private reportBuilder As StringBuilder
