@@ -4,7 +4,8 @@ Imports System.Windows.Forms
 ' Job 5 of the migrator UI (039), the mapping templates window (ActivityLogExport.MappingSettingsForm) from the publish
 ' wizard's mapping templates page (start → wizard → page → edit templates): a column mapping template picked in the tree
 ' shows its column list on the mapping page; Add opens the column mapping dialog (ColumnMappingForm), whose Set hands the
-' mapping to the window's list; Save writes it into the template. The window lists the saved templates through its
+' mapping to the window's list; Save writes it into the template; the row's Edit opens the column editor
+' (MappingEditorForm) on it. The window lists the saved templates through its
 ' reporter under hidden key names (none is listed here), so the test puts the saved template's node in as that listing would.
 Public Class MappingSettingsFormTests
     Implements IDisposable
@@ -22,6 +23,7 @@ Public Class MappingSettingsFormTests
         Pelvera.XPlica.MappingSettings.CreateInstance("Contoso columns", False).Save()
         Dim standardRows As Integer = -1
         Dim listed As New List(Of String)
+        Dim edited As String = Nothing
         ' The column mapping dialog is modal inside the window: a timer of its own works it.
         Dim dialogTimer As New Timer With {.Interval = 200}
         AddHandler dialogTimer.Tick, Sub()
@@ -35,6 +37,14 @@ Public Class MappingSettingsFormTests
                                          Finally
                                              dialog.Close()
                                          End Try
+                                     End Sub
+        Dim editorTimer As New Timer With {.Interval = 200}
+        AddHandler editorTimer.Tick, Sub()
+                                         Dim editor As ActivityLogExport.MappingEditorForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingEditorForm)().SingleOrDefault()
+                                         If editor Is Nothing Then Return
+                                         editorTimer.Stop()
+                                         edited = editor.DestinationTextBox.Text
+                                         editor.Close()
                                      End Sub
         Dim windowTimer As New Timer With {.Interval = 200}
         AddHandler windowTimer.Tick, Sub()
@@ -50,12 +60,18 @@ Public Class MappingSettingsFormTests
                                              window.MappingAddButton.PerformClick()
                                              listed.AddRange(list.Groups(2).Items.Cast(Of ListViewItem)().Select(Function(item) item.Text & "=" & item.SubItems(2).Text))
                                              window.EditNodeButton.PerformClick()
+                                             For Each item As ListViewItem In list.Items
+                                                 item.Selected = item.Group Is list.Groups(2)
+                                             Next
+                                             editorTimer.Start()
+                                             window.btnEditEntry.PerformClick()
                                          Finally
                                              window.Close()
                                          End Try
                                      End Sub
         OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
         dialogTimer.Dispose()
+        editorTimer.Dispose()
 
         Assert.Equal(14, standardRows)
         Assert.Equal({"Department=Dept"}, listed)
@@ -63,6 +79,7 @@ Public Class MappingSettingsFormTests
         Dim column As Pelvera.XPlica.MappingColumns = saved.ColumnMapping.columns.Single()
         Assert.Equal("Department", column.Destination)
         Assert.Equal("Dept", column.Source)
+        Assert.Equal("Department", edited)
     End Sub
 
     ' The domain page of the same window: a new (saved, empty) domain template picked shows the page with its empty grid,

@@ -59,8 +59,24 @@ Namespace ActivityLogExport
         Private fieldKey As String = String.Empty
         Private alternateValueIndex As Integer
         Private currentIndex As Integer
-        Private columnIndex As Integer
-        Private columnsCount As Integer
+        ' The edited column's row and the list's row count under the names the column editor's opener sets
+        ' (EditSelectedItem) and the row loader and the editor's Next/Previous read.
+        Private Property columnIndex As Integer
+            Get
+                Return currentIndex
+            End Get
+            Set(ByVal value As Integer)
+                currentIndex = value
+            End Set
+        End Property
+        Private Property columnsCount As Integer
+            Get
+                Return totalItems
+            End Get
+            Set(ByVal value As Integer)
+                totalItems = value
+            End Set
+        End Property
         Private SelectedItemIndex As Integer
         Private selectedMappingIndex As Integer = MappingNodeIndex
         ' The image of a new template node (the tree's template image list: 3, the selected one beside it).
