@@ -939,7 +939,7 @@ Partial Public Class TaskSettingsBatchView
 
 #Region "Private Method and Functions"
 
-    Private Sub txtExportTaskName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtExportTaskName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtExportTaskName.TextChanged
         IsDirty = True
     End Sub
 
@@ -1642,7 +1642,7 @@ Partial Public Class TaskSettingsBatchView
         End Try
     End Sub
 
-    Private Sub ProfileList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ProfileList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceProfileList.SelectedIndexChanged
         IsDirty = True
         ClearError()
     End Sub
@@ -1681,7 +1681,7 @@ Partial Public Class TaskSettingsBatchView
         End Try
     End Sub
 
-    Private Sub ProfileListDestination_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ProfileListDestination_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationProfileList.SelectedIndexChanged
         IsDirty = True
         ClearError()
     End Sub

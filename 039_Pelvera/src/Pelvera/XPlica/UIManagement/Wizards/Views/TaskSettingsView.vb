@@ -1381,7 +1381,7 @@ Public Class TaskSettingsView
 
     Private _userName As String
 
-    Private Sub ProfileList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ProfileList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProfileList.SelectedIndexChanged, SourceProfileList.SelectedIndexChanged
         IsDirty = True
         ClearError()
     End Sub
@@ -1423,7 +1423,7 @@ Public Class TaskSettingsView
         End Try
     End Sub
 
-    Private Sub ProfileListDestination_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ProfileListDestination_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationProfileList.SelectedIndexChanged
         IsDirty = True
         ClearError()
     End Sub
