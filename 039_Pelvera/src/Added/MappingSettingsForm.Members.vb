@@ -59,17 +59,46 @@ Namespace ActivityLogExport
         Private fieldKey As String = String.Empty
         Private alternateValueIndex As Integer
         Private currentIndex As Integer
-        Private columnIndex As Integer
-        Private columnsCount As Integer
+        ' The edited column's row and the list's row count under the names the column editor's opener sets
+        ' (EditSelectedItem) and the row loader and the editor's Next/Previous read.
+        Private Property columnIndex As Integer
+            Get
+                Return currentIndex
+            End Get
+            Set(ByVal value As Integer)
+                currentIndex = value
+            End Set
+        End Property
+        Private Property columnsCount As Integer
+            Get
+                Return totalItems
+            End Get
+            Set(ByVal value As Integer)
+                totalItems = value
+            End Set
+        End Property
         Private SelectedItemIndex As Integer
         Private selectedMappingIndex As Integer = MappingNodeIndex
         ' The image of a new template node (the tree's template image list: 3, the selected one beside it).
         Private Const mappingNodeSelectedImage As Integer = 3
 
         ' The templates being edited (part 035's stores).
-        Private MetadataDefaults As MappingSettings
         Private currentMappingSettings As MappingSettings
-        Private columnMapping As MappingSettings
+        ' The same template under the names the load (currentMappingSettings), the save (columnMapping) and the
+        ' metadata rows (MetadataDefaults) use.
+        Private Property columnMapping As MappingSettings
+            Get
+                Return currentMappingSettings
+            End Get
+            Set(ByVal value As MappingSettings)
+                currentMappingSettings = value
+            End Set
+        End Property
+        Private ReadOnly Property MetadataDefaults As MappingSettings
+            Get
+                Return currentMappingSettings
+            End Get
+        End Property
         Private columns As List(Of MappingColumns)
         Private userMapping As UserMappingSettings
         Private userMappings As UserMappingSettings
@@ -87,20 +116,52 @@ Namespace ActivityLogExport
 
         ' The grids' tables.
         Private itemTable As DataTable
-        Private mappingTable As New DataTable
-        Private singleReportMapingTable As New DataTable
         Private listMappingTable As New DataTable
         Private templateTable As New DataTable
         Private permissionTable As New DataTable
-        Private userTable As New DataTable
-        Private domainTable As New DataTable
         Private columnRowTable As New DataTable
         Private columnOptionTable As New DataTable
         Private columnOptionsTable As New DataTable
         Private dtObjectsList As New DataTable
         Private filterTable As New DataTable
-        Private dmView As New DataTable
-        Private suView As New DataTable
+        ' The domain page's table (its grid's, keyed on the target) and the user page's (keyed on the source) under
+        ' the names the load, the add and the save use.
+        Private ReadOnly Property mappingTable As DataTable
+            Get
+                Return sourceTable
+            End Get
+        End Property
+        Private ReadOnly Property domainTable As DataTable
+            Get
+                Return sourceTable
+            End Get
+        End Property
+        Private Property dmView As DataTable
+            Get
+                Return sourceTable
+            End Get
+            Set(ByVal value As DataTable)
+                sourceTable = value
+            End Set
+        End Property
+        Private ReadOnly Property singleReportMapingTable As DataTable
+            Get
+                Return targetTable
+            End Get
+        End Property
+        Private ReadOnly Property userTable As DataTable
+            Get
+                Return targetTable
+            End Get
+        End Property
+        Private Property suView As DataTable
+            Get
+                Return targetTable
+            End Get
+            Set(ByVal value As DataTable)
+                targetTable = value
+            End Set
+        End Property
         Private spView As New DataTable
         Private currentColumnRow As DataRow
         Private reportBuilder As StringBuilder
