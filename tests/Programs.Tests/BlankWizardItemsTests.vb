@@ -14,7 +14,7 @@ Imports Pelvera.Windows.Application.Logging
 ''' <summary>
 ''' Job 5 of the importer through the blank wizard: its items page opens SelectItemsDialog on the task and the web the
 ''' navigator holds; a folder and its destination picked there (Add, OK) go into the task's items, the page shows them,
-''' and Finish saves the task with its items file. The wizard is opened as a task manager command does (host, session,
+''' and Finish saves the task with its items file, which 002's importer runner then imports. The wizard is opened as a task manager command does (host, session,
 ''' navigator; ShowDialog) and driven by a timer. The navigator's web is 032's connection to a site on the SharePoint
 ''' stand-in (127.0.0.1, a free port), made behind the request-parity check, as no page of the wizard connects one.
 ''' </summary>
@@ -191,6 +191,23 @@ Public Class BlankWizardItemsTests
         Dim saved As New TaskSettings("Reports import", Res.TASK_COMMAND_LINE)
         Assert.Equal(_siteUrl, saved.Site.URL)
         Assert.Equal(2, File.ReadAllLines(saved.TaskSettingsCSVFile).Length)
+        ' 002's importer runner (MigrationRunners.MigrationTaskRunner, as its progress form creates it) runs the saved task:
+        ' the items file is its entry list, and the folder's file arrives in the library's folder (there already).
+        Using context As New Microsoft.SharePoint.Client.ClientContext(_siteUrl)
+            context.Web.Lists.GetByTitle("Shared Documents").RootFolder.Folders.Add("2024")
+            context.ExecuteQuery()
+        End Using
+        Dim admin As New NetworkCredential("admin", "admin-pw", "TEST")
+        Dim runner As New App.Text.MigrationRunners.MigrationTaskRunner("Reports import", Res.TASK_COMMAND_LINE, "TEST\admin", CInt(SPAuthenticationMode.Windows), admin, False, False, False)
+        ImporterRunTests.HandConnection(runner, web.Lists.Single().Url, admin)
+        Dim formRunner As App.Text.AppSupport.ITaskRunner = runner
+        Assert.True(formRunner.CreateTaskActivityPersistance(Path.Combine(_root, "run")))
+        Assert.Equal(Pelvera.DocKIT.RunTaskResult.CompletedSuccessfully, formRunner.RunTask("Reports import", False))
+        Using context As New Microsoft.SharePoint.Client.ClientContext(_siteUrl)
+            Dim content As Microsoft.SharePoint.Client.ClientResult(Of Stream) = context.Web.GetFileByServerRelativeUrl("/sites/importer/Shared Documents/2024/summary.txt").OpenBinaryStream()
+            context.ExecuteQuery()
+            Assert.Equal("the summary", New StreamReader(content.Value).ReadToEnd())
+        End Using
     End Sub
 
 End Class

@@ -62,12 +62,12 @@ Public Class ImporterRunTests
     ''' made as the runner makes it once 032's request-parity check has let it through: HttpRequestManager's plain
     ''' constructor, Windows credentials and its protocol managers; then the web and the library of the URL.
     ''' </summary>
-    Private Sub HandConnection(ByVal runner As TaskRunner, ByVal libraryUrl As String)
+    Friend Shared Sub HandConnection(ByVal runner As TaskRunner, ByVal libraryUrl As String, ByVal admin As NetworkCredential)
         Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase
         Dim manager As SPRequestManager = CType(FormatterServices.GetUninitializedObject(GetType(SPRequestManager)), SPRequestManager)
         GetType(HttpRequestManager).GetConstructor(flags, Nothing, Type.EmptyTypes, Nothing).Invoke(manager, Nothing)
         Dim setField = Sub(target As Object, type As Type, name As String, value As Object) type.GetField(name, flags).SetValue(target, value)
-        setField(manager, GetType(HttpRequestManager), "_credentials", _admin)
+        setField(manager, GetType(HttpRequestManager), "_credentials", admin)
         setField(manager, GetType(HttpRequestManager), "_provider", StsProvider.Default)
         setField(manager, GetType(HttpRequestManager), "_authenticationMode", Pelvera.SharePoint.Remoting.AuthenticationManagement.AuthenticationMode.Windows)
         For Each kind As Type In New Type() {GetType(SoapRequestManager), GetType(RestRequestManager), GetType(CSOMRequestManager), GetType(RpcRequestManager)}
@@ -113,7 +113,7 @@ Public Class ImporterRunTests
 
         Dim runner As New App.Text.MigrationRunners.MigrationTaskRunner(TaskName, TaskTypeValue.DocumentMigration, _
             "TEST\admin", CInt(SPAuthenticationMode.Windows), _admin, False, False, False)
-        HandConnection(runner, _siteUrl & "/Shared Documents")
+        HandConnection(runner, _siteUrl & "/Shared Documents", _admin)
         Dim formRunner As App.Text.AppSupport.ITaskRunner = runner
         AddHandler formRunner.TaskRunnerEventSource.ProgressChanged, Sub(sender, e) reported.Add(e.Status())
         Assert.True(formRunner.CreateTaskActivityPersistance(logFolder))

@@ -245,7 +245,8 @@ namespace Pelvera.Dockit.Importing.Model
         public const string COL_CREATE_ROOT_FOLDER = "COL_CREATE_ROOT_FOLDER";
         public const string COL_CREATE_TOP_LEVEL_FOLDER = "COL_CREATE_TOP_LEVEL_FOLDER";
         public const string COL_CREATE_UNAVAILABLE_FOLDERS = "COL_CREATE_UNAVAILABLE_FOLDERS";
-        public const string COL_DESTINATION_PATH = "COL_DESTINATION_PATH";
+        // The items file (ItemsToImport.Save) is the runner's entry list (TaskRunner.20, .14): its header takes the runner's names.
+        public const string COL_DESTINATION_PATH = ProcessManagement.StringResource.DestinationUrlColumnName;
         public const string COL_DO_NOT_IMPORT_ANY_CONTENT = "COL_DO_NOT_IMPORT_ANY_CONTENT";
         public const string COL_FAVORITE_LOCATION = "COL_FAVORITE_LOCATION";
         public const string COL_FAVORITE_SHORTCUT_PATH = "COL_FAVORITE_SHORTCUT_PATH";
@@ -269,7 +270,7 @@ namespace Pelvera.Dockit.Importing.Model
         public const string COL_PREPEND_TEXT = "COL_PREPEND_TEXT";
         public const string COL_PROPERTIES = "COL_PROPERTIES";
         public const string COL_SELECTED_PROPERTIES = "COL_SELECTED_PROPERTIES";
-        public const string COL_SOURCE_PATH = "COL_SOURCE_PATH";
+        public const string COL_SOURCE_PATH = ProcessManagement.StringResource.SourcePathColumnName;
         public const string COL_TYPE = "COL_TYPE";
         public const string COL_USER_DISPLAY = "COL_USER_DISPLAY";
         public const string DISPLAY_CONTENT = "DISPLAY_CONTENT";
@@ -277,8 +278,9 @@ namespace Pelvera.Dockit.Importing.Model
         public const string DISPLAY_CONTENT_FORMAT = "DISPLAY_CONTENT_FORMAT";
         public const string DISPLAY_NODATA = "DISPLAY_NODATA";
         public const string FILE_EXT_XML = "FILE_EXT_XML";
-        public const string FORMAT_1013 = "FORMAT_1013";
-        public const string FORMAT_OTHERS = "FORMAT_OTHERS";
+        // A line of the items file: its fields and delimiters as ItemsToImport.Save hands them (12 fields, 11 for other types).
+        public const string FORMAT_1013 = "{0}{1}{2}{3}{4}{5}{6}{7}{8}{9}{10}{11}{12}{13}{14}{15}{16}{17}{18}{19}{20}{21}{22}";
+        public const string FORMAT_OTHERS = "{0}{1}{2}{3}{4}{5}{6}{7}{8}{9}{10}{11}{12}{13}{14}{15}{16}{17}{18}{19}{20}";
         public const string FUNC_ERROR_TITLE = "FUNC_ERROR_TITLE";
         public const string ITEMS_SELECTED_FILE = "ITEMS_SELECTED_FILE";
         public const string ITEMS_SELECTED_PATH = "ITEMS_SELECTED_PATH";
@@ -292,7 +294,8 @@ namespace Pelvera.Dockit.Importing.Model
         public const string SUBJCT_GENERAL_ERROR = "SUBJCT_GENERAL_ERROR";
         public const string SUBJCT_METADATA_ERROR = "SUBJCT_METADATA_ERROR";
         public const string SUBJCT_READ_EXCEPTION = "SUBJCT_READ_EXCEPTION";
-        public const string TASK_COMMAND_LINE = "TASK_COMMAND_LINE";
+        // The type whose items file (TaskSettingsCSVFile) the runner reads as its entries (TaskRunner.20).
+        public const string TASK_COMMAND_LINE = ProcessManagement.TaskTypeValue.DocumentMigration;
         public const string TASK_SHAREPOINT1013 = "TASK_SHAREPOINT1013";
         public const string TRAVERSAL_ALL = "TRAVERSAL_ALL";
         public const string TRAVERSAL_FILE = "TRAVERSAL_FILE";
