@@ -105,10 +105,9 @@ Public Class SelectItemsDialogTests
             Dim sourceTree As TreeView = Find(Of TreeView)(dialog, "SourceTreeView")
             Assert.NotEmpty(sourceTree.Nodes)
 
-            ' The source folder typed and entered: a favourite of the task, selected.
-            Dim pathBox As TextBox = Find(Of TextBox)(dialog, "SourcePathTextBox")
-            pathBox.Text = source
-            GetType(Control).GetMethod("OnKeyUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(pathBox, New Object() {New KeyEventArgs(Keys.Enter)})
+            ' The source folder typed and Go clicked (Enter does the same, BlankWizardItemsTests): a favourite of the task, selected.
+            Find(Of TextBox)(dialog, "SourcePathTextBox").Text = source
+            Find(Of Button)(dialog, "GOButton").PerformClick()
             Assert.Equal(source, CStr(sourceTree.SelectedNode.Tag))
             Assert.Contains(source, task.DockitFavorites.FavoritesLocation())
 

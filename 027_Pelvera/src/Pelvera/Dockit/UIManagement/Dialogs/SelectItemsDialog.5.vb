@@ -342,7 +342,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             End Try
         End Sub
 
-        Private Sub GOButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub GOButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GOButton.Click
             SelectTreeNode()
         End Sub
 
