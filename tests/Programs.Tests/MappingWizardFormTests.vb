@@ -78,12 +78,15 @@ Public Class MappingWizardFormTests
     ''' <summary>
     ''' Job 6 of the importer UI: mapping templates in the mapping window (MappingWizard.MappingWizardForm, opened with
     ''' True as App/Scheduling/MappingWizardView.vb:284 opens it). A new column mapping template is named in the group
-    ''' dialog and saved with the mapping list's rows; selecting it loads them back; Copy saves it under a new name.
+    ''' dialog and saved with the mapping list's rows; selecting it loads them back; Edit opens a row's value dialog; Copy
+    ''' saves it under a new name.
     ''' </summary>
     <Fact>
     Public Sub AColumnMappingTemplateIsSavedLoadedAndCopied()
         Dim saved As Pelvera.DocKIT.Controls.MappingSettings = Nothing
         Dim loadedRows As New List(Of String)
+        Dim editedShown As Boolean = False
+        Dim editWaits As Integer = 0
         Using window As New MappingWizard.MappingWizardForm(True)
             Dim steps As New List(Of Func(Of Boolean))
             steps.Add(Function()
@@ -107,6 +110,22 @@ Public Class MappingWizardFormTests
                           window.TemplateTreeView.SelectedNode = window.TemplateTreeView.Nodes(0)
                           window.TemplateTreeView.SelectedNode = window.TemplateTreeView.Nodes(0).Nodes(0)
                           loadedRows.AddRange(window.ItemsToMapListView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                          window.ItemsToMapListView.Items(0).Selected = True
+                          window.EditButton.PerformClick()
+                          Return True
+                      End Function)
+            steps.Add(Function()
+                          ' Edit opens the selected row's value dialog.
+                          Dim d = OpenDialog(Of MappingWizard.SetValueForm)()
+                          editWaits += 1
+                          If d Is Nothing AndAlso editWaits > 30 Then Throw New TimeoutException("Edit opened no value dialog")
+                          If d Is Nothing Then Return False
+                          editedShown = True
+                          d.DialogResult = DialogResult.Cancel
+                          Return True
+                      End Function)
+            steps.Add(Function()
+                          If OpenDialog(Of MappingWizard.SetValueForm)() IsNot Nothing Then Return False
                           window.CopyToolStripButton.PerformClick()
                           Return True
                       End Function)
@@ -125,6 +144,7 @@ Public Class MappingWizardFormTests
             Dim failure As Func(Of Exception) = Drive(window, steps)
             window.ShowDialog()
             Assert.Null(failure())
+            Assert.True(editedShown)
             Assert.Equal({"Contracts", "Invoices"}, window.TemplateTreeView.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
         End Using
 

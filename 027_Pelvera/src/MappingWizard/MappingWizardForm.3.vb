@@ -55,8 +55,8 @@ Partial Public Class MappingWizardForm
 
     Public Sub New(ByVal isEpmInstalled As Boolean)
 
-        ' This call is required by the Windows Form Designer.
-        InitializeComponent()
+        ' The parameterless constructor runs InitializeComponent and joins the buttons' and lists' handlers.
+        Me.New()
 
         ' Add any initialization after the InitializeComponent() call.
         _stepPage1 = WizardPages.TabPages.Item(0)
