@@ -1,7 +1,8 @@
 ' The quick-update wizard's first page, which no file of the first commit holds: written from its caller
 ' (Navigators/DefaultTaskNavigator creates it with its view name and the task settings and sets its Description) as a
-' plain page on its siblings' base. It chooses the account the wizard's pages connect with: the host's Credential,
-' which UrlSelectionView and its dialogs read.
+' plain page on its siblings' base. It takes the site address (the task's DestinationSite.URL, which UrlSelectionView
+' connects to) and chooses the account the wizard's pages connect with: the host's Credential, which UrlSelectionView
+' and its dialogs read.
 Imports System.Windows.Forms
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.Dockit.AllList.Updating.Model
@@ -13,6 +14,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.QuickUpdateViews
         Implements IWizardViewTransition
 
         Private ReadOnly _taskSettings As TaskSettings
+        Friend WithEvents UrlText As New TextBox With {.Name = "UrlText", .Width = 400}
         Friend WithEvents CurrentAccountOption As New RadioButton With {.Name = "CurrentAccountOption", .Checked = True, .AutoSize = True}
         Friend WithEvents OtherAccountOption As New RadioButton With {.Name = "OtherAccountOption", .AutoSize = True}
         Friend WithEvents UserNameText As New TextBox With {.Name = "UserNameText", .Width = 240, .Enabled = False}
@@ -24,17 +26,20 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.QuickUpdateViews
             _taskSettings = settings
             CurrentAccountOption.Text = "Current Windows account"
             OtherAccountOption.Text = "Other account"
+            UrlText.Text = settings.DestinationSite.URL
             Dim layout As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .Padding = New Padding(12)}
-            layout.Controls.Add(CurrentAccountOption, 0, 0)
+            layout.Controls.Add(New Label With {.Text = "Site URL", .AutoSize = True}, 0, 0)
+            layout.Controls.Add(UrlText, 1, 0)
+            layout.Controls.Add(CurrentAccountOption, 0, 1)
             layout.SetColumnSpan(CurrentAccountOption, 2)
-            layout.Controls.Add(OtherAccountOption, 0, 1)
+            layout.Controls.Add(OtherAccountOption, 0, 2)
             layout.SetColumnSpan(OtherAccountOption, 2)
-            layout.Controls.Add(New Label With {.Text = "User name", .AutoSize = True}, 0, 2)
-            layout.Controls.Add(UserNameText, 1, 2)
-            layout.Controls.Add(New Label With {.Text = "Password", .AutoSize = True}, 0, 3)
-            layout.Controls.Add(PasswordText, 1, 3)
-            layout.Controls.Add(New Label With {.Text = "Domain", .AutoSize = True}, 0, 4)
-            layout.Controls.Add(DomainText, 1, 4)
+            layout.Controls.Add(New Label With {.Text = "User name", .AutoSize = True}, 0, 3)
+            layout.Controls.Add(UserNameText, 1, 3)
+            layout.Controls.Add(New Label With {.Text = "Password", .AutoSize = True}, 0, 4)
+            layout.Controls.Add(PasswordText, 1, 4)
+            layout.Controls.Add(New Label With {.Text = "Domain", .AutoSize = True}, 0, 5)
+            layout.Controls.Add(DomainText, 1, 5)
             Controls.Add(layout)
         End Sub
 
@@ -68,6 +73,10 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.QuickUpdateViews
             End Get
         End Property
 
+        Private Sub UrlText_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles UrlText.TextChanged
+            IsDirty = True
+        End Sub
+
         Private Sub AccountOption_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles OtherAccountOption.CheckedChanged
             UserNameText.Enabled = OtherAccountOption.Checked
             PasswordText.Enabled = OtherAccountOption.Checked
@@ -76,6 +85,10 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.QuickUpdateViews
         End Sub
 
         Public Overrides Function Validate() As Boolean
+            If UrlText.Text.Trim().Length = 0 Then
+                ShowErrorMessage(UrlText, "Enter the site URL.")
+                Return False
+            End If
             If OtherAccountOption.Checked AndAlso UserNameText.Text.Trim().Length = 0 Then
                 ShowErrorMessage(UserNameText, "Enter the user name.")
                 Return False
@@ -83,8 +96,9 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Wizards.QuickUpdateViews
             Return True
         End Function
 
-        ''' <summary>Hands the chosen account to the wizard (its Credential), which the next pages connect with.</summary>
+        ''' <summary>Keeps the site address in the task and hands the chosen account to the wizard (its Credential).</summary>
         Public Overrides Sub Save()
+            _taskSettings.DestinationSite.URL = UrlText.Text.Trim().TrimEnd("/"c)
             Dim wizard = TryCast(Me.ParentForm, TaskWizardForm)
             If wizard Is Nothing Then Return
             If OtherAccountOption.Checked Then
