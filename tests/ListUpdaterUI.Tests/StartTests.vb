@@ -71,6 +71,16 @@ Public Class StartTests
     End Sub
 
     ''' <summary>
+    ''' A rollback task of the library type opens the library wizard on its list page (BatchTaskNavigator's SourceList,
+    ''' UpdateViews/LookupFileView), whose lookup file dialog takes its filter from the page's resources.
+    ''' </summary>
+    <Fact>
+    Public Sub LibraryTypeWithRollbackOpensTheBatchWizardOnItsListPage()
+        Dim shown As Tuple(Of String, String, Boolean) = RunInDataFolder(Function() ListUpdater.Startup.Run({"Contacts", "LibraryTaskTypeName", "Rollback"}), "LibraryTaskWizard")
+        Assert.Equal("LookupFileView", shown.Item2)
+    End Sub
+
+    ''' <summary>
     ''' Runs the start in a data folder of its own; once the wizard form is shown, notes its type, the page in its
     ''' page panel and whether Finish is on, and cancels it. Run must then answer False (nothing saved).
     ''' </summary>
