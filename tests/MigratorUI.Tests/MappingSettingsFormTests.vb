@@ -127,6 +127,40 @@ Public Class MappingSettingsFormTests
         Assert.StartsWith("LEGACY", reloaded.PermissionsMapping.DomainsList.Single().Source)
     End Sub
 
+    ' The list template page of the same window: a new (saved, empty) list template mapping picked shows the page with its
+    ' empty grid; a source and a target template typed in the page's boxes are added as a pair; Save writes the pair into
+    ' the template. (A saved pair is not loaded, edited or removed here: those write and read its cells under hidden
+    ' column names, placeholders that are not the grid's.)
+    <Fact>
+    Public Sub ListTemplatePageAddsATypedPairAndSaveWritesItIntoTheTemplate()
+        Pelvera.XPlica.ListTemplateOptionsManager.Create("Contoso lists").Save()
+        Dim rows As New List(Of Integer)
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             window.NavigationTreeView.Nodes(6).Nodes.Add("Contoso lists", "Contoso lists")
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(6).Nodes(0)
+                                             rows.Add(window.TemplateGrid.Rows.Count)
+                                             window.ListComboBox.Text = "Announcements"
+                                             window.SiteComboBox.Text = "News"
+                                             window.AddTemplateButton.PerformClick()
+                                             rows.Add(window.TemplateGrid.Rows.Count)
+                                             window.EditNodeButton.PerformClick()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+
+        Assert.Equal({0, 1}, rows)
+        Dim pair As Pelvera.XPlica.TemplatePair = Pelvera.XPlica.ListTemplateOptionsManager.Retrieve("Contoso lists").Templates.MappedTemplates.Single()
+        Assert.Equal("Announcements", pair.SourceListTemplate)
+        Assert.Equal("News", pair.TargetListTemplate)
+    End Sub
+
     ' start → publish wizard → mapping templates page → its edit button; the window's own timer works the window.
     Private Shared Sub OpenTheWindowFromTheMappingTemplatesPage(ByVal windowTimer As Timer)
         Dim timer As New Timer With {.Interval = 200}

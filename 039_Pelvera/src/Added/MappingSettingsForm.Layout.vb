@@ -28,9 +28,7 @@ Partial Class MappingSettingsForm
     Friend WithEvents OverviewListView As System.Windows.Forms.ListView
     Friend WithEvents listsListView As System.Windows.Forms.ListView
     Friend WithEvents mappingGrid As System.Windows.Forms.DataGridView
-    Friend WithEvents listMappingGrid As System.Windows.Forms.DataGridView
     Friend WithEvents uwvView As System.Windows.Forms.DataGridView
-    Friend WithEvents Lsview As System.Windows.Forms.DataGridView
     Friend WithEvents ColumnRowsGrid As System.Windows.Forms.DataGridView
     Friend WithEvents TemplateGrid As System.Windows.Forms.DataGridView
     Friend WithEvents PropertiesGrid As System.Windows.Forms.DataGridView
@@ -41,8 +39,9 @@ Partial Class MappingSettingsForm
     Friend WithEvents txtSourceValue As System.Windows.Forms.TextBox
     Friend WithEvents sharePointColumnsTextBox As System.Windows.Forms.TextBox
     Friend WithEvents metadataColumnsTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents textBoxSharePointColumn As System.Windows.Forms.TextBox
-    Friend WithEvents textBoxMetadataColumnName As System.Windows.Forms.TextBox
+    ' The column store page's links that import a site's columns and metadata columns into its boxes.
+    Friend WithEvents ImportSharePointColumnsLink As System.Windows.Forms.LinkLabel
+    Friend WithEvents ImportMetadataColumnsLink As System.Windows.Forms.LinkLabel
     Friend WithEvents ColumnValueTextBox As System.Windows.Forms.TextBox
     Friend WithEvents ColumnNameTextBox As System.Windows.Forms.TextBox
     Friend WithEvents removeColumnOptionButton As System.Windows.Forms.Button
@@ -53,7 +52,6 @@ Partial Class MappingSettingsForm
     Friend WithEvents DeleteNodeButton As System.Windows.Forms.Button
     Friend WithEvents DeleteColumnRowButton As System.Windows.Forms.Button
     Friend WithEvents DeleteAllNodesButton As System.Windows.Forms.Button
-    Friend WithEvents removeListMappingButton As System.Windows.Forms.Button
     Friend WithEvents clearListMappingsButton As System.Windows.Forms.Button
     Friend WithEvents btnRemoveEntry As System.Windows.Forms.Button
     Friend WithEvents btnEditEntry As System.Windows.Forms.Button
@@ -63,7 +61,6 @@ Partial Class MappingSettingsForm
     Friend WithEvents EditNodeButton As System.Windows.Forms.Button
     Friend WithEvents AddTemplateButton As System.Windows.Forms.Button
     Friend WithEvents AddColumnRowButton As System.Windows.Forms.Button
-    Friend WithEvents saveListMappingButton As System.Windows.Forms.Button
     Friend WithEvents configureButton As System.Windows.Forms.Button
     Friend WithEvents btnSaveEntry As System.Windows.Forms.Button
     Friend WithEvents addButton3 As System.Windows.Forms.Button
@@ -140,6 +137,38 @@ Partial Class MappingSettingsForm
             Return MetadataListView
         End Get
     End Property
+    ' The column store page's boxes under the names the load (LoadColumnLists) uses.
+    Private ReadOnly Property textBoxSharePointColumn As System.Windows.Forms.TextBox
+        Get
+            Return sharePointColumnsTextBox
+        End Get
+    End Property
+    Private ReadOnly Property textBoxMetadataColumnName As System.Windows.Forms.TextBox
+        Get
+            Return metadataColumnsTextBox
+        End Get
+    End Property
+    ' The list template page's grid and its add and remove buttons under the names other halves use.
+    Private ReadOnly Property listMappingGrid As System.Windows.Forms.DataGridView
+        Get
+            Return TemplateGrid
+        End Get
+    End Property
+    Private ReadOnly Property Lsview As System.Windows.Forms.DataGridView
+        Get
+            Return TemplateGrid
+        End Get
+    End Property
+    Private ReadOnly Property saveListMappingButton As System.Windows.Forms.Button
+        Get
+            Return AddTemplateButton
+        End Get
+    End Property
+    Private ReadOnly Property removeListMappingButton As System.Windows.Forms.Button
+        Get
+            Return DeleteTemplateButton
+        End Get
+    End Property
     Private ReadOnly Property MainTabControl As System.Windows.Forms.TabControl
         Get
             Return SettingsTabControl
@@ -185,9 +214,7 @@ Partial Class MappingSettingsForm
         Me.OverviewListView = New System.Windows.Forms.ListView()
         Me.listsListView = New System.Windows.Forms.ListView()
         Me.mappingGrid = New System.Windows.Forms.DataGridView()
-        Me.listMappingGrid = New System.Windows.Forms.DataGridView()
         Me.uwvView = New System.Windows.Forms.DataGridView()
-        Me.Lsview = New System.Windows.Forms.DataGridView()
         Me.ColumnRowsGrid = New System.Windows.Forms.DataGridView()
         Me.TemplateGrid = New System.Windows.Forms.DataGridView()
         Me.PropertiesGrid = New System.Windows.Forms.DataGridView()
@@ -198,8 +225,8 @@ Partial Class MappingSettingsForm
         Me.txtSourceValue = New System.Windows.Forms.TextBox()
         Me.sharePointColumnsTextBox = New System.Windows.Forms.TextBox()
         Me.metadataColumnsTextBox = New System.Windows.Forms.TextBox()
-        Me.textBoxSharePointColumn = New System.Windows.Forms.TextBox()
-        Me.textBoxMetadataColumnName = New System.Windows.Forms.TextBox()
+        Me.ImportSharePointColumnsLink = New System.Windows.Forms.LinkLabel With {.Name = "ImportSharePointColumnsLink", .Text = "ImportSharePointColumnsLink", .AutoSize = True}
+        Me.ImportMetadataColumnsLink = New System.Windows.Forms.LinkLabel With {.Name = "ImportMetadataColumnsLink", .Text = "ImportMetadataColumnsLink", .AutoSize = True}
         Me.ColumnValueTextBox = New System.Windows.Forms.TextBox()
         Me.ColumnNameTextBox = New System.Windows.Forms.TextBox()
         Me.removeColumnOptionButton = New System.Windows.Forms.Button()
@@ -210,7 +237,6 @@ Partial Class MappingSettingsForm
         Me.DeleteNodeButton = New System.Windows.Forms.Button()
         Me.DeleteColumnRowButton = New System.Windows.Forms.Button()
         Me.DeleteAllNodesButton = New System.Windows.Forms.Button()
-        Me.removeListMappingButton = New System.Windows.Forms.Button()
         Me.clearListMappingsButton = New System.Windows.Forms.Button()
         Me.btnRemoveEntry = New System.Windows.Forms.Button()
         Me.btnEditEntry = New System.Windows.Forms.Button()
@@ -220,7 +246,6 @@ Partial Class MappingSettingsForm
         Me.EditNodeButton = New System.Windows.Forms.Button()
         Me.AddTemplateButton = New System.Windows.Forms.Button()
         Me.AddColumnRowButton = New System.Windows.Forms.Button()
-        Me.saveListMappingButton = New System.Windows.Forms.Button()
         Me.configureButton = New System.Windows.Forms.Button()
         Me.btnSaveEntry = New System.Windows.Forms.Button()
         Me.addButton3 = New System.Windows.Forms.Button()
@@ -306,9 +331,7 @@ Partial Class MappingSettingsForm
         Me.OverviewListView.Name = "OverviewListView"
         Me.listsListView.Name = "listsListView"
         Me.mappingGrid.Name = "mappingGrid"
-        Me.listMappingGrid.Name = "listMappingGrid"
         Me.uwvView.Name = "uwvView"
-        Me.Lsview.Name = "Lsview"
         Me.ColumnRowsGrid.Name = "ColumnRowsGrid"
         Me.TemplateGrid.Name = "TemplateGrid"
         Me.PropertiesGrid.Name = "PropertiesGrid"
@@ -319,8 +342,6 @@ Partial Class MappingSettingsForm
         Me.txtSourceValue.Name = "txtSourceValue"
         Me.sharePointColumnsTextBox.Name = "sharePointColumnsTextBox"
         Me.metadataColumnsTextBox.Name = "metadataColumnsTextBox"
-        Me.textBoxSharePointColumn.Name = "textBoxSharePointColumn"
-        Me.textBoxMetadataColumnName.Name = "textBoxMetadataColumnName"
         Me.ColumnValueTextBox.Name = "ColumnValueTextBox"
         Me.ColumnNameTextBox.Name = "ColumnNameTextBox"
         Me.removeColumnOptionButton.Name = "removeColumnOptionButton"
@@ -331,7 +352,6 @@ Partial Class MappingSettingsForm
         Me.DeleteNodeButton.Name = "DeleteNodeButton"
         Me.DeleteColumnRowButton.Name = "DeleteColumnRowButton"
         Me.DeleteAllNodesButton.Name = "DeleteAllNodesButton"
-        Me.removeListMappingButton.Name = "removeListMappingButton"
         Me.clearListMappingsButton.Name = "clearListMappingsButton"
         Me.btnRemoveEntry.Name = "btnRemoveEntry"
         Me.btnEditEntry.Name = "btnEditEntry"
@@ -341,7 +361,6 @@ Partial Class MappingSettingsForm
         Me.EditNodeButton.Name = "EditNodeButton"
         Me.AddTemplateButton.Name = "AddTemplateButton"
         Me.AddColumnRowButton.Name = "AddColumnRowButton"
-        Me.saveListMappingButton.Name = "saveListMappingButton"
         Me.configureButton.Name = "configureButton"
         Me.btnSaveEntry.Name = "btnSaveEntry"
         Me.addButton3.Name = "addButton3"
@@ -489,7 +508,7 @@ Partial Class MappingSettingsForm
         Me.SiteComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ListComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ModeComboBox.Size = New System.Drawing.Size(160, 23)
-        Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.SourceListView, Me.TargetListView, Me.UrlTextBox, Me.PasswordTextBox, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel, Me.ButtonPanel, Me.ListPanel, Me.SiteComboBox, Me.ListComboBox})
+        Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.SourceListView, Me.TargetListView, Me.UrlTextBox, Me.PasswordTextBox, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel, Me.ButtonPanel, Me.ListPanel})
         Me.DefaultTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.PropertiesGrid, Me.mappingGrid, Me.ItemsGrid, Me.SecondContentHostPanel, Me.DefaultTabPageRow, Me.ExtrasRow, Me.MainToolStrip2})
         Me.MappingTabPage.Text = "Mapping"
         Me.MappingTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
@@ -532,12 +551,10 @@ Partial Class MappingSettingsForm
         Me.ColumnStoreTabPage.Text = "ColumnStore"
         Me.ColumnStoreTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.ColumnStoreTabPageRow.AutoSize = True
-        Me.textBoxSharePointColumn.Width = 160
-        Me.textBoxMetadataColumnName.Width = 160
-        Me.ColumnStoreTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.textBoxSharePointColumn, Me.textBoxMetadataColumnName})
+        Me.ColumnStoreTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ImportSharePointColumnsLink, Me.ImportMetadataColumnsLink})
         Me.sharePointColumnsTextBox.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.metadataColumnsTextBox.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.metadataColumnsTextBox.Visible = False
+        Me.metadataColumnsTextBox.Dock = System.Windows.Forms.DockStyle.Right
+        Me.metadataColumnsTextBox.Width = 300
         Me.sharePointColumnsTextBox.Multiline = True
         Me.metadataColumnsTextBox.Multiline = True
         Me.ColumnStoreTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.sharePointColumnsTextBox, Me.metadataColumnsTextBox, Me.ColumnStoreTabPageRow})
@@ -564,21 +581,26 @@ Partial Class MappingSettingsForm
         Me.EditTemplateButton.Text = "EditTemplateButton"
         Me.DeleteTemplateButton.AutoSize = True
         Me.DeleteTemplateButton.Text = "DeleteTemplateButton"
-        Me.saveListMappingButton.AutoSize = True
-        Me.saveListMappingButton.Text = "saveListMappingButton"
-        Me.removeListMappingButton.AutoSize = True
-        Me.removeListMappingButton.Text = "removeListMappingButton"
         Me.clearListMappingsButton.AutoSize = True
         Me.clearListMappingsButton.Text = "clearListMappingsButton"
         Me.configureButton.AutoSize = True
         Me.configureButton.Text = "configureButton"
-        Me.ListTemplateTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.AddTemplateButton, Me.EditTemplateButton, Me.DeleteTemplateButton, Me.saveListMappingButton, Me.removeListMappingButton, Me.clearListMappingsButton, Me.configureButton})
+        Me.ListTemplateTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ListComboBox, Me.SiteComboBox, Me.AddTemplateButton, Me.EditTemplateButton, Me.DeleteTemplateButton, Me.clearListMappingsButton, Me.configureButton})
         Me.TemplateGrid.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.listMappingGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        ' The list template pairs: the table's columns are the names the add writes (keyed on the source template, as
+        ' its Find takes it); the grid's columns the names the save reads its cells by.
+        Me.listMappingTable.Columns.Add(ExportWizard.Strings2.dny(), GetType(String))
+        Me.listMappingTable.Columns.Add(ExportWizard.Strings2.dob(), GetType(String))
+        Me.listMappingTable.PrimaryKey = New System.Data.DataColumn() {Me.listMappingTable.Columns(ExportWizard.Strings2.dny())}
+        Me.TemplateGrid.AutoGenerateColumns = False
+        Me.TemplateGrid.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.TemplateGrid.AllowUserToAddRows = False
+        Me.TemplateGrid.Columns.Add(New System.Windows.Forms.DataGridViewTextBoxColumn With {.Name = ExportWizard.Strings2.SourceTemplateColumn(), .DataPropertyName = ExportWizard.Strings2.dny()})
+        Me.TemplateGrid.Columns.Add(New System.Windows.Forms.DataGridViewTextBoxColumn With {.Name = ExportWizard.Strings2.TargetTemplateColumn(), .DataPropertyName = ExportWizard.Strings2.dob()})
+        Me.TemplateGrid.DataSource = Me.listMappingTable
         Me.listsListView.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.listMappingGrid.Visible = False
         Me.listsListView.Visible = False
-        Me.ListTemplateTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.TemplateGrid, Me.listMappingGrid, Me.listsListView, Me.ListTemplateTabPageRow})
+        Me.ListTemplateTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.TemplateGrid, Me.listsListView, Me.ListTemplateTabPageRow})
         Me.SelectNodeTabPage.Text = "SelectNode"
         Me.SelectNodeTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.SelectNodeTabPageRow.AutoSize = True
@@ -593,9 +615,7 @@ Partial Class MappingSettingsForm
         Me.addButton3.Text = "addButton3"
         Me.PermissionTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.addButton2, Me.addButton3})
         Me.uwvView.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Lsview.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Lsview.Visible = False
-        Me.PermissionTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.uwvView, Me.Lsview, Me.PermissionTabPageRow})
+        Me.PermissionTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.uwvView, Me.PermissionTabPageRow})
         Me.SettingsTabControl.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.DomainTabPage, Me.UserTabPage, Me.DefaultTabPage, Me.MappingTabPage, Me.BcsTabPage, Me.SettingsTab, Me.ColumnStoreTabPage, Me.BulkAttributeTabPage, Me.ListTemplateTabPage, Me.SelectNodeTabPage, Me.PermissionTabPage})
         '
         ' the lists' views
@@ -664,6 +684,14 @@ Partial Class MappingSettingsForm
         AddHandler Me.btnRemoveEntry.Click, AddressOf Me.OnResetClick
         AddHandler Me.MetadataListView.MouseDoubleClick, AddressOf Me.OnGroupMouseClick
         AddHandler Me.MetadataListView.KeyDown, AddressOf Me.OnKeyDown
+        AddHandler Me.AddTemplateButton.Click, AddressOf Me.SaveMapping
+        AddHandler Me.EditTemplateButton.Click, AddressOf Me.BeginEditMapping
+        AddHandler Me.DeleteTemplateButton.Click, AddressOf Me.RemoveMapping
+        AddHandler Me.clearListMappingsButton.Click, AddressOf Me.ClearMappings
+        AddHandler Me.sharePointColumnsTextBox.TextChanged, AddressOf Me.ApplyColumnLists
+        AddHandler Me.metadataColumnsTextBox.TextChanged, AddressOf Me.ApplyColumnLists
+        AddHandler Me.ImportSharePointColumnsLink.LinkClicked, AddressOf Me.ImportSharePointColumns
+        AddHandler Me.ImportMetadataColumnsLink.LinkClicked, AddressOf Me.ImportMetadataColumns
     End Sub
 
 End Class

@@ -111,13 +111,26 @@ Namespace ActivityLogExport
         Private currentListTemplateOptions As ListTemplateOptionsManager
         Private currentTemplateOptions As ListTemplateOptionsManager
         Private columnStore As Pelvera.XPlica.ColumnStoreManager
-        Private columnMappingStore As Pelvera.XPlica.ColumnStoreManager
+        ' The column store page's store: the one the root's select retrieves is the one its boxes rebuild and save.
+        Private Property columnMappingStore As Pelvera.XPlica.ColumnStoreManager
+            Get
+                Return columnStore
+            End Get
+            Set(ByVal value As Pelvera.XPlica.ColumnStoreManager)
+                columnStore = value
+            End Set
+        End Property
         Private columnSource As AppHost.DataSourceHelper
 
         ' The grids' tables.
         Private itemTable As DataTable
         Private listMappingTable As New DataTable
-        Private templateTable As New DataTable
+        ' The list template page's pairs under the name the template's load fills.
+        Private ReadOnly Property templateTable As DataTable
+            Get
+                Return listMappingTable
+            End Get
+        End Property
         Private permissionTable As New DataTable
         Private columnRowTable As New DataTable
         Private columnOptionTable As New DataTable
@@ -191,7 +204,15 @@ Namespace ActivityLogExport
         Private columnOptionsChanged As Boolean
         Private isAdministratorViewChanged As Boolean
         Private modifiedFlag As Boolean
-        Private metadataColumnLoading As Boolean
+        ' Set while the column store page's boxes are filled (the flag ApplyColumnLists reads as isLoading).
+        Private Property metadataColumnLoading As Boolean
+            Get
+                Return isLoading
+            End Get
+            Set(ByVal value As Boolean)
+                isLoading = value
+            End Set
+        End Property
         Private XMLNeedToSave As Boolean
         Private IsDeleteMapping As Boolean
         Private entriesChanged As Boolean
