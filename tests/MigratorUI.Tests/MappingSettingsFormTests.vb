@@ -161,6 +161,40 @@ Public Class MappingSettingsFormTests
         Assert.Equal("News", pair.TargetListTemplate)
     End Sub
 
+    ' The permission page of the same window: a new (saved, empty) permission mapping picked shows the page with its empty
+    ' grid; a source and a target permission typed in the page's boxes are added as a pair; Save writes the pair into the
+    ' template. (A saved pair is not loaded here: the load writes its cells under hidden column names, placeholders that
+    ' are not the grid table's.)
+    <Fact>
+    Public Sub PermissionPageAddsATypedPairAndSaveWritesItIntoTheTemplate()
+        Pelvera.XPlica.UserMappingSettings.CreateInstance("Contoso permissions", False, False, True, False).Save(False, False, True)
+        Dim rows As New List(Of Integer)
+        Dim windowTimer As New Timer With {.Interval = 200}
+        AddHandler windowTimer.Tick, Sub()
+                                         Dim window As ActivityLogExport.MappingSettingsForm = Application.OpenForms.OfType(Of ActivityLogExport.MappingSettingsForm)().SingleOrDefault()
+                                         If window Is Nothing Then Return
+                                         windowTimer.Stop()
+                                         Try
+                                             window.NavigationTreeView.Nodes(2).Nodes.Add("Contoso permissions", "Contoso permissions")
+                                             window.NavigationTreeView.SelectedNode = window.NavigationTreeView.Nodes(2).Nodes(0)
+                                             rows.Add(window.SiteListGrid.Rows.Count)
+                                             window.PasswordTextBox.Text = "Full Control"
+                                             window.UrlTextBox.Text = "Contribute"
+                                             window.PermissionAddButton.PerformClick()
+                                             rows.Add(window.SiteListGrid.Rows.Count)
+                                             window.EditNodeButton.PerformClick()
+                                         Finally
+                                             window.Close()
+                                         End Try
+                                     End Sub
+        OpenTheWindowFromTheMappingTemplatesPage(windowTimer)
+
+        Assert.Equal({0, 1}, rows)
+        Dim pair As Pelvera.XPlica.MappingPermissions = Pelvera.XPlica.UserMappingSettings.CreateInstance("Contoso permissions", False, False, True, False).PermissionsMapping.PermissionsList.Single()
+        Assert.Equal("Full Control", pair.Source)
+        Assert.Equal("Contribute", pair.Destination)
+    End Sub
+
     ' start → publish wizard → mapping templates page → its edit button; the window's own timer works the window.
     Private Shared Sub OpenTheWindowFromTheMappingTemplatesPage(ByVal windowTimer As Timer)
         Dim timer As New Timer With {.Interval = 200}

@@ -85,6 +85,11 @@ Partial Class MappingSettingsForm
     Friend WithEvents UserAddButton As System.Windows.Forms.Button
     Friend WithEvents UserRemoveButton As System.Windows.Forms.Button
     Friend WithEvents UserClearButton As System.Windows.Forms.Button
+    ' The permission page's add, remove and clear buttons (their handlers OnAddClick, OnRemoveClick, OnClearClick; no
+    ' half names the buttons).
+    Friend WithEvents PermissionAddButton As System.Windows.Forms.Button
+    Friend WithEvents PermissionRemoveButton As System.Windows.Forms.Button
+    Friend WithEvents PermissionClearButton As System.Windows.Forms.Button
     Friend WithEvents UserTabPageRow As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents DefaultTabPageRow As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents MappingTabPageRow As System.Windows.Forms.FlowLayoutPanel
@@ -268,6 +273,9 @@ Partial Class MappingSettingsForm
         Me.UserAddButton = New System.Windows.Forms.Button With {.Name = "UserAddButton", .Text = "UserAddButton", .AutoSize = True}
         Me.UserRemoveButton = New System.Windows.Forms.Button With {.Name = "UserRemoveButton", .Text = "UserRemoveButton", .AutoSize = True}
         Me.UserClearButton = New System.Windows.Forms.Button With {.Name = "UserClearButton", .Text = "UserClearButton", .AutoSize = True}
+        Me.PermissionAddButton = New System.Windows.Forms.Button With {.Name = "PermissionAddButton", .Text = "PermissionAddButton", .AutoSize = True, .Location = New System.Drawing.Point(4, 4)}
+        Me.PermissionRemoveButton = New System.Windows.Forms.Button With {.Name = "PermissionRemoveButton", .Text = "PermissionRemoveButton", .AutoSize = True, .Location = New System.Drawing.Point(164, 4)}
+        Me.PermissionClearButton = New System.Windows.Forms.Button With {.Name = "PermissionClearButton", .Text = "PermissionClearButton", .AutoSize = True, .Location = New System.Drawing.Point(324, 4)}
         Me.UserTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
         Me.DefaultTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
         Me.MappingTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
@@ -492,23 +500,17 @@ Partial Class MappingSettingsForm
         Me.SelectionListView.Size = New System.Drawing.Size(160, 90)
         Me.RecentListView.Size = New System.Drawing.Size(160, 90)
         Me.HistoryListView.Size = New System.Drawing.Size(160, 90)
-        Me.SourceListView.Size = New System.Drawing.Size(160, 90)
-        Me.TargetListView.Size = New System.Drawing.Size(160, 90)
         Me.DetailTextBox.Size = New System.Drawing.Size(160, 23)
         Me.SearchTextBox.Size = New System.Drawing.Size(160, 23)
         Me.FilterTextBox.Size = New System.Drawing.Size(160, 23)
-        Me.UrlTextBox.Size = New System.Drawing.Size(160, 23)
-        Me.PasswordTextBox.Size = New System.Drawing.Size(160, 23)
         Me.FirstLinkLabel.Size = New System.Drawing.Size(160, 23)
         Me.SecondLinkLabel.Size = New System.Drawing.Size(160, 23)
         Me.HistoryPanel.Size = New System.Drawing.Size(160, 90)
         Me.ContentHostPanel.Size = New System.Drawing.Size(160, 90)
-        Me.ButtonPanel.Size = New System.Drawing.Size(160, 90)
-        Me.ListPanel.Size = New System.Drawing.Size(160, 90)
         Me.SiteComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ListComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ModeComboBox.Size = New System.Drawing.Size(160, 23)
-        Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.SourceListView, Me.TargetListView, Me.UrlTextBox, Me.PasswordTextBox, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel, Me.ButtonPanel, Me.ListPanel})
+        Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel})
         Me.DefaultTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.PropertiesGrid, Me.mappingGrid, Me.ItemsGrid, Me.SecondContentHostPanel, Me.DefaultTabPageRow, Me.ExtrasRow, Me.MainToolStrip2})
         Me.MappingTabPage.Text = "Mapping"
         Me.MappingTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
@@ -615,7 +617,24 @@ Partial Class MappingSettingsForm
         Me.addButton3.Text = "addButton3"
         Me.PermissionTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.addButton2, Me.addButton3})
         Me.uwvView.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.PermissionTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.uwvView, Me.PermissionTabPageRow})
+        ' the permission pairs: the first list's checked names fill the first box, the second list's the second box
+        Me.TargetListView.Bounds = New System.Drawing.Rectangle(4, 4, 200, 90)
+        Me.PasswordTextBox.Bounds = New System.Drawing.Rectangle(4, 98, 200, 23)
+        Me.SourceListView.Bounds = New System.Drawing.Rectangle(212, 4, 200, 90)
+        Me.UrlTextBox.Bounds = New System.Drawing.Rectangle(212, 98, 200, 23)
+        Me.TargetListView.CheckBoxes = True
+        Me.SourceListView.CheckBoxes = True
+        Me.ListPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ListPanel.Height = 126
+        Me.ListPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.TargetListView, Me.PasswordTextBox, Me.SourceListView, Me.UrlTextBox})
+        Me.ButtonPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ButtonPanel.Height = 32
+        Me.ButtonPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.PermissionAddButton, Me.PermissionRemoveButton, Me.PermissionClearButton})
+        Me.SiteListGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SiteListGrid.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.SiteListGrid.AllowUserToAddRows = False
+        Me.uwvView.Visible = False
+        Me.PermissionTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.SiteListGrid, Me.uwvView, Me.ButtonPanel, Me.ListPanel, Me.PermissionTabPageRow})
         Me.SettingsTabControl.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.DomainTabPage, Me.UserTabPage, Me.DefaultTabPage, Me.MappingTabPage, Me.BcsTabPage, Me.SettingsTab, Me.ColumnStoreTabPage, Me.BulkAttributeTabPage, Me.ListTemplateTabPage, Me.SelectNodeTabPage, Me.PermissionTabPage})
         '
         ' the lists' views
@@ -684,6 +703,13 @@ Partial Class MappingSettingsForm
         AddHandler Me.btnRemoveEntry.Click, AddressOf Me.OnResetClick
         AddHandler Me.MetadataListView.MouseDoubleClick, AddressOf Me.OnGroupMouseClick
         AddHandler Me.MetadataListView.KeyDown, AddressOf Me.OnKeyDown
+        AddHandler Me.PermissionAddButton.Click, AddressOf Me.OnAddClick
+        AddHandler Me.PermissionRemoveButton.Click, AddressOf Me.OnRemoveClick
+        AddHandler Me.PermissionClearButton.Click, AddressOf Me.OnClearClick
+        AddHandler Me.TargetListView.ItemChecked, AddressOf Me.OnFirstListItemChecked
+        AddHandler Me.SourceListView.ItemChecked, AddressOf Me.OnSecondListItemChecked
+        AddHandler Me.TargetListView.ItemSelectionChanged, AddressOf Me.OnFirstListItemSelectionChanged
+        AddHandler Me.SourceListView.ItemSelectionChanged, AddressOf Me.OnSecondListItemSelectionChanged
         AddHandler Me.AddTemplateButton.Click, AddressOf Me.SaveMapping
         AddHandler Me.EditTemplateButton.Click, AddressOf Me.BeginEditMapping
         AddHandler Me.DeleteTemplateButton.Click, AddressOf Me.RemoveMapping

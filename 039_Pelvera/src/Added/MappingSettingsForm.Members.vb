@@ -131,12 +131,31 @@ Namespace ActivityLogExport
                 Return listMappingTable
             End Get
         End Property
-        Private permissionTable As New DataTable
+        ' The permission page's pairs (its grid's table, siteTable) under the names the load, the new template's
+        ' rows, the add and the save use; each reads and writes them by position (the source, then the target, the key).
+        Private ReadOnly Property permissionTable As DataTable
+            Get
+                Return siteTable
+            End Get
+        End Property
+        Private ReadOnly Property dtObjectsList As DataTable
+            Get
+                Return siteTable
+            End Get
+        End Property
+        Private ReadOnly Property filterTable As DataTable
+            Get
+                Return siteTable
+            End Get
+        End Property
+        Private ReadOnly Property spView As DataTable
+            Get
+                Return siteTable
+            End Get
+        End Property
         Private columnRowTable As New DataTable
         Private columnOptionTable As New DataTable
         Private columnOptionsTable As New DataTable
-        Private dtObjectsList As New DataTable
-        Private filterTable As New DataTable
         ' The domain page's table (its grid's, keyed on the target) and the user page's (keyed on the source) under
         ' the names the load, the add and the save use.
         Private ReadOnly Property mappingTable As DataTable
@@ -175,7 +194,6 @@ Namespace ActivityLogExport
                 targetTable = value
             End Set
         End Property
-        Private spView As New DataTable
         Private currentColumnRow As DataRow
         Private reportBuilder As StringBuilder
 
