@@ -44,7 +44,6 @@ Partial Class MappingSettingsForm
     Friend WithEvents ImportMetadataColumnsLink As System.Windows.Forms.LinkLabel
     Friend WithEvents ColumnValueTextBox As System.Windows.Forms.TextBox
     Friend WithEvents ColumnNameTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents removeColumnOptionButton As System.Windows.Forms.Button
     Friend WithEvents removeButton As System.Windows.Forms.Button
     Friend WithEvents clearColumnOptionsButton As System.Windows.Forms.Button
     Friend WithEvents clearButton As System.Windows.Forms.Button
@@ -90,6 +89,8 @@ Partial Class MappingSettingsForm
     Friend WithEvents PermissionAddButton As System.Windows.Forms.Button
     Friend WithEvents PermissionRemoveButton As System.Windows.Forms.Button
     Friend WithEvents PermissionClearButton As System.Windows.Forms.Button
+    ' The bulk attribute page's add button (its handler AddColumnOption; no half names it).
+    Friend WithEvents ColumnOptionAddButton As System.Windows.Forms.Button
     Friend WithEvents UserTabPageRow As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents DefaultTabPageRow As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents MappingTabPageRow As System.Windows.Forms.FlowLayoutPanel
@@ -174,6 +175,12 @@ Partial Class MappingSettingsForm
             Return DeleteTemplateButton
         End Get
     End Property
+    ' The bulk attribute page's remove button under the name the add and remove use.
+    Private ReadOnly Property removeColumnOptionButton As System.Windows.Forms.Button
+        Get
+            Return DeleteColumnOptionButton
+        End Get
+    End Property
     Private ReadOnly Property MainTabControl As System.Windows.Forms.TabControl
         Get
             Return SettingsTabControl
@@ -234,7 +241,7 @@ Partial Class MappingSettingsForm
         Me.ImportMetadataColumnsLink = New System.Windows.Forms.LinkLabel With {.Name = "ImportMetadataColumnsLink", .Text = "ImportMetadataColumnsLink", .AutoSize = True}
         Me.ColumnValueTextBox = New System.Windows.Forms.TextBox()
         Me.ColumnNameTextBox = New System.Windows.Forms.TextBox()
-        Me.removeColumnOptionButton = New System.Windows.Forms.Button()
+        Me.ColumnOptionAddButton = New System.Windows.Forms.Button With {.Name = "ColumnOptionAddButton", .Text = "ColumnOptionAddButton", .AutoSize = True}
         Me.removeButton = New System.Windows.Forms.Button()
         Me.clearColumnOptionsButton = New System.Windows.Forms.Button()
         Me.clearButton = New System.Windows.Forms.Button()
@@ -352,7 +359,6 @@ Partial Class MappingSettingsForm
         Me.metadataColumnsTextBox.Name = "metadataColumnsTextBox"
         Me.ColumnValueTextBox.Name = "ColumnValueTextBox"
         Me.ColumnNameTextBox.Name = "ColumnNameTextBox"
-        Me.removeColumnOptionButton.Name = "removeColumnOptionButton"
         Me.removeButton.Name = "removeButton"
         Me.clearColumnOptionsButton.Name = "clearColumnOptionsButton"
         Me.clearButton.Name = "clearButton"
@@ -567,12 +573,12 @@ Partial Class MappingSettingsForm
         Me.EditColumnOptionButton.Text = "EditColumnOptionButton"
         Me.DeleteColumnOptionButton.AutoSize = True
         Me.DeleteColumnOptionButton.Text = "DeleteColumnOptionButton"
-        Me.removeColumnOptionButton.AutoSize = True
-        Me.removeColumnOptionButton.Text = "removeColumnOptionButton"
         Me.clearColumnOptionsButton.AutoSize = True
         Me.clearColumnOptionsButton.Text = "clearColumnOptionsButton"
-        Me.BulkAttributeTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.EditColumnOptionButton, Me.DeleteColumnOptionButton, Me.removeColumnOptionButton, Me.clearColumnOptionsButton})
+        Me.BulkAttributeTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ColumnOptionAddButton, Me.EditColumnOptionButton, Me.DeleteColumnOptionButton, Me.clearColumnOptionsButton})
         Me.UserMappingGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.UserMappingGrid.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.UserMappingGrid.AllowUserToAddRows = False
         Me.BulkAttributeTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.UserMappingGrid, Me.BulkAttributeTabPageRow})
         Me.ListTemplateTabPage.Text = "ListTemplate"
         Me.ListTemplateTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
@@ -710,6 +716,9 @@ Partial Class MappingSettingsForm
         AddHandler Me.SourceListView.ItemChecked, AddressOf Me.OnSecondListItemChecked
         AddHandler Me.TargetListView.ItemSelectionChanged, AddressOf Me.OnFirstListItemSelectionChanged
         AddHandler Me.SourceListView.ItemSelectionChanged, AddressOf Me.OnSecondListItemSelectionChanged
+        AddHandler Me.ColumnOptionAddButton.Click, AddressOf Me.AddColumnOption
+        AddHandler Me.DeleteColumnOptionButton.Click, AddressOf Me.RemoveColumnOption
+        AddHandler Me.clearColumnOptionsButton.Click, AddressOf Me.ClearColumnOptions
         AddHandler Me.AddTemplateButton.Click, AddressOf Me.SaveMapping
         AddHandler Me.EditTemplateButton.Click, AddressOf Me.BeginEditMapping
         AddHandler Me.DeleteTemplateButton.Click, AddressOf Me.RemoveMapping

@@ -154,8 +154,18 @@ Namespace ActivityLogExport
             End Get
         End Property
         Private columnRowTable As New DataTable
-        Private columnOptionTable As New DataTable
-        Private columnOptionsTable As New DataTable
+        ' The bulk attribute page's column options (its grid's table, userMappingTable) under the names the load, the add,
+        ' the remove and the clear use.
+        Private ReadOnly Property columnOptionTable As DataTable
+            Get
+                Return userMappingTable
+            End Get
+        End Property
+        Private ReadOnly Property columnOptionsTable As DataTable
+            Get
+                Return userMappingTable
+            End Get
+        End Property
         ' The domain page's table (its grid's, keyed on the target) and the user page's (keyed on the source) under
         ' the names the load, the add and the save use.
         Private ReadOnly Property mappingTable As DataTable
