@@ -719,6 +719,8 @@ Partial Class MappingSettingsForm
         AddHandler Me.ColumnOptionAddButton.Click, AddressOf Me.AddColumnOption
         AddHandler Me.DeleteColumnOptionButton.Click, AddressOf Me.RemoveColumnOption
         AddHandler Me.clearColumnOptionsButton.Click, AddressOf Me.ClearColumnOptions
+        AddHandler Me.ListComboBox.KeyPress, AddressOf Me.OnSearchKeyPress
+        AddHandler Me.listsListView.SelectedIndexChanged, AddressOf Me.OnListSelectionChanged
         AddHandler Me.AddTemplateButton.Click, AddressOf Me.SaveMapping
         AddHandler Me.EditTemplateButton.Click, AddressOf Me.BeginEditMapping
         AddHandler Me.DeleteTemplateButton.Click, AddressOf Me.RemoveMapping
