@@ -28,9 +28,7 @@ Partial Class MappingSettingsForm
     Friend WithEvents OverviewListView As System.Windows.Forms.ListView
     Friend WithEvents listsListView As System.Windows.Forms.ListView
     Friend WithEvents mappingGrid As System.Windows.Forms.DataGridView
-    Friend WithEvents listMappingGrid As System.Windows.Forms.DataGridView
     Friend WithEvents uwvView As System.Windows.Forms.DataGridView
-    Friend WithEvents Lsview As System.Windows.Forms.DataGridView
     Friend WithEvents ColumnRowsGrid As System.Windows.Forms.DataGridView
     Friend WithEvents TemplateGrid As System.Windows.Forms.DataGridView
     Friend WithEvents PropertiesGrid As System.Windows.Forms.DataGridView
@@ -41,11 +39,11 @@ Partial Class MappingSettingsForm
     Friend WithEvents txtSourceValue As System.Windows.Forms.TextBox
     Friend WithEvents sharePointColumnsTextBox As System.Windows.Forms.TextBox
     Friend WithEvents metadataColumnsTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents textBoxSharePointColumn As System.Windows.Forms.TextBox
-    Friend WithEvents textBoxMetadataColumnName As System.Windows.Forms.TextBox
+    ' The column store page's links that import a site's columns and metadata columns into its boxes.
+    Friend WithEvents ImportSharePointColumnsLink As System.Windows.Forms.LinkLabel
+    Friend WithEvents ImportMetadataColumnsLink As System.Windows.Forms.LinkLabel
     Friend WithEvents ColumnValueTextBox As System.Windows.Forms.TextBox
     Friend WithEvents ColumnNameTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents removeColumnOptionButton As System.Windows.Forms.Button
     Friend WithEvents removeButton As System.Windows.Forms.Button
     Friend WithEvents clearColumnOptionsButton As System.Windows.Forms.Button
     Friend WithEvents clearButton As System.Windows.Forms.Button
@@ -53,7 +51,6 @@ Partial Class MappingSettingsForm
     Friend WithEvents DeleteNodeButton As System.Windows.Forms.Button
     Friend WithEvents DeleteColumnRowButton As System.Windows.Forms.Button
     Friend WithEvents DeleteAllNodesButton As System.Windows.Forms.Button
-    Friend WithEvents removeListMappingButton As System.Windows.Forms.Button
     Friend WithEvents clearListMappingsButton As System.Windows.Forms.Button
     Friend WithEvents btnRemoveEntry As System.Windows.Forms.Button
     Friend WithEvents btnEditEntry As System.Windows.Forms.Button
@@ -63,7 +60,6 @@ Partial Class MappingSettingsForm
     Friend WithEvents EditNodeButton As System.Windows.Forms.Button
     Friend WithEvents AddTemplateButton As System.Windows.Forms.Button
     Friend WithEvents AddColumnRowButton As System.Windows.Forms.Button
-    Friend WithEvents saveListMappingButton As System.Windows.Forms.Button
     Friend WithEvents configureButton As System.Windows.Forms.Button
     Friend WithEvents btnSaveEntry As System.Windows.Forms.Button
     Friend WithEvents addButton3 As System.Windows.Forms.Button
@@ -88,6 +84,13 @@ Partial Class MappingSettingsForm
     Friend WithEvents UserAddButton As System.Windows.Forms.Button
     Friend WithEvents UserRemoveButton As System.Windows.Forms.Button
     Friend WithEvents UserClearButton As System.Windows.Forms.Button
+    ' The permission page's add, remove and clear buttons (their handlers OnAddClick, OnRemoveClick, OnClearClick; no
+    ' half names the buttons).
+    Friend WithEvents PermissionAddButton As System.Windows.Forms.Button
+    Friend WithEvents PermissionRemoveButton As System.Windows.Forms.Button
+    Friend WithEvents PermissionClearButton As System.Windows.Forms.Button
+    ' The bulk attribute page's add button (its handler AddColumnOption; no half names it).
+    Friend WithEvents ColumnOptionAddButton As System.Windows.Forms.Button
     Friend WithEvents UserTabPageRow As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents DefaultTabPageRow As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents MappingTabPageRow As System.Windows.Forms.FlowLayoutPanel
@@ -140,6 +143,44 @@ Partial Class MappingSettingsForm
             Return MetadataListView
         End Get
     End Property
+    ' The column store page's boxes under the names the load (LoadColumnLists) uses.
+    Private ReadOnly Property textBoxSharePointColumn As System.Windows.Forms.TextBox
+        Get
+            Return sharePointColumnsTextBox
+        End Get
+    End Property
+    Private ReadOnly Property textBoxMetadataColumnName As System.Windows.Forms.TextBox
+        Get
+            Return metadataColumnsTextBox
+        End Get
+    End Property
+    ' The list template page's grid and its add and remove buttons under the names other halves use.
+    Private ReadOnly Property listMappingGrid As System.Windows.Forms.DataGridView
+        Get
+            Return TemplateGrid
+        End Get
+    End Property
+    Private ReadOnly Property Lsview As System.Windows.Forms.DataGridView
+        Get
+            Return TemplateGrid
+        End Get
+    End Property
+    Private ReadOnly Property saveListMappingButton As System.Windows.Forms.Button
+        Get
+            Return AddTemplateButton
+        End Get
+    End Property
+    Private ReadOnly Property removeListMappingButton As System.Windows.Forms.Button
+        Get
+            Return DeleteTemplateButton
+        End Get
+    End Property
+    ' The bulk attribute page's remove button under the name the add and remove use.
+    Private ReadOnly Property removeColumnOptionButton As System.Windows.Forms.Button
+        Get
+            Return DeleteColumnOptionButton
+        End Get
+    End Property
     Private ReadOnly Property MainTabControl As System.Windows.Forms.TabControl
         Get
             Return SettingsTabControl
@@ -185,9 +226,7 @@ Partial Class MappingSettingsForm
         Me.OverviewListView = New System.Windows.Forms.ListView()
         Me.listsListView = New System.Windows.Forms.ListView()
         Me.mappingGrid = New System.Windows.Forms.DataGridView()
-        Me.listMappingGrid = New System.Windows.Forms.DataGridView()
         Me.uwvView = New System.Windows.Forms.DataGridView()
-        Me.Lsview = New System.Windows.Forms.DataGridView()
         Me.ColumnRowsGrid = New System.Windows.Forms.DataGridView()
         Me.TemplateGrid = New System.Windows.Forms.DataGridView()
         Me.PropertiesGrid = New System.Windows.Forms.DataGridView()
@@ -198,11 +237,11 @@ Partial Class MappingSettingsForm
         Me.txtSourceValue = New System.Windows.Forms.TextBox()
         Me.sharePointColumnsTextBox = New System.Windows.Forms.TextBox()
         Me.metadataColumnsTextBox = New System.Windows.Forms.TextBox()
-        Me.textBoxSharePointColumn = New System.Windows.Forms.TextBox()
-        Me.textBoxMetadataColumnName = New System.Windows.Forms.TextBox()
+        Me.ImportSharePointColumnsLink = New System.Windows.Forms.LinkLabel With {.Name = "ImportSharePointColumnsLink", .Text = "ImportSharePointColumnsLink", .AutoSize = True}
+        Me.ImportMetadataColumnsLink = New System.Windows.Forms.LinkLabel With {.Name = "ImportMetadataColumnsLink", .Text = "ImportMetadataColumnsLink", .AutoSize = True}
         Me.ColumnValueTextBox = New System.Windows.Forms.TextBox()
         Me.ColumnNameTextBox = New System.Windows.Forms.TextBox()
-        Me.removeColumnOptionButton = New System.Windows.Forms.Button()
+        Me.ColumnOptionAddButton = New System.Windows.Forms.Button With {.Name = "ColumnOptionAddButton", .Text = "ColumnOptionAddButton", .AutoSize = True}
         Me.removeButton = New System.Windows.Forms.Button()
         Me.clearColumnOptionsButton = New System.Windows.Forms.Button()
         Me.clearButton = New System.Windows.Forms.Button()
@@ -210,7 +249,6 @@ Partial Class MappingSettingsForm
         Me.DeleteNodeButton = New System.Windows.Forms.Button()
         Me.DeleteColumnRowButton = New System.Windows.Forms.Button()
         Me.DeleteAllNodesButton = New System.Windows.Forms.Button()
-        Me.removeListMappingButton = New System.Windows.Forms.Button()
         Me.clearListMappingsButton = New System.Windows.Forms.Button()
         Me.btnRemoveEntry = New System.Windows.Forms.Button()
         Me.btnEditEntry = New System.Windows.Forms.Button()
@@ -220,7 +258,6 @@ Partial Class MappingSettingsForm
         Me.EditNodeButton = New System.Windows.Forms.Button()
         Me.AddTemplateButton = New System.Windows.Forms.Button()
         Me.AddColumnRowButton = New System.Windows.Forms.Button()
-        Me.saveListMappingButton = New System.Windows.Forms.Button()
         Me.configureButton = New System.Windows.Forms.Button()
         Me.btnSaveEntry = New System.Windows.Forms.Button()
         Me.addButton3 = New System.Windows.Forms.Button()
@@ -243,6 +280,9 @@ Partial Class MappingSettingsForm
         Me.UserAddButton = New System.Windows.Forms.Button With {.Name = "UserAddButton", .Text = "UserAddButton", .AutoSize = True}
         Me.UserRemoveButton = New System.Windows.Forms.Button With {.Name = "UserRemoveButton", .Text = "UserRemoveButton", .AutoSize = True}
         Me.UserClearButton = New System.Windows.Forms.Button With {.Name = "UserClearButton", .Text = "UserClearButton", .AutoSize = True}
+        Me.PermissionAddButton = New System.Windows.Forms.Button With {.Name = "PermissionAddButton", .Text = "PermissionAddButton", .AutoSize = True, .Location = New System.Drawing.Point(4, 4)}
+        Me.PermissionRemoveButton = New System.Windows.Forms.Button With {.Name = "PermissionRemoveButton", .Text = "PermissionRemoveButton", .AutoSize = True, .Location = New System.Drawing.Point(164, 4)}
+        Me.PermissionClearButton = New System.Windows.Forms.Button With {.Name = "PermissionClearButton", .Text = "PermissionClearButton", .AutoSize = True, .Location = New System.Drawing.Point(324, 4)}
         Me.UserTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
         Me.DefaultTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
         Me.MappingTabPageRow = New System.Windows.Forms.FlowLayoutPanel()
@@ -306,9 +346,7 @@ Partial Class MappingSettingsForm
         Me.OverviewListView.Name = "OverviewListView"
         Me.listsListView.Name = "listsListView"
         Me.mappingGrid.Name = "mappingGrid"
-        Me.listMappingGrid.Name = "listMappingGrid"
         Me.uwvView.Name = "uwvView"
-        Me.Lsview.Name = "Lsview"
         Me.ColumnRowsGrid.Name = "ColumnRowsGrid"
         Me.TemplateGrid.Name = "TemplateGrid"
         Me.PropertiesGrid.Name = "PropertiesGrid"
@@ -319,11 +357,8 @@ Partial Class MappingSettingsForm
         Me.txtSourceValue.Name = "txtSourceValue"
         Me.sharePointColumnsTextBox.Name = "sharePointColumnsTextBox"
         Me.metadataColumnsTextBox.Name = "metadataColumnsTextBox"
-        Me.textBoxSharePointColumn.Name = "textBoxSharePointColumn"
-        Me.textBoxMetadataColumnName.Name = "textBoxMetadataColumnName"
         Me.ColumnValueTextBox.Name = "ColumnValueTextBox"
         Me.ColumnNameTextBox.Name = "ColumnNameTextBox"
-        Me.removeColumnOptionButton.Name = "removeColumnOptionButton"
         Me.removeButton.Name = "removeButton"
         Me.clearColumnOptionsButton.Name = "clearColumnOptionsButton"
         Me.clearButton.Name = "clearButton"
@@ -331,7 +366,6 @@ Partial Class MappingSettingsForm
         Me.DeleteNodeButton.Name = "DeleteNodeButton"
         Me.DeleteColumnRowButton.Name = "DeleteColumnRowButton"
         Me.DeleteAllNodesButton.Name = "DeleteAllNodesButton"
-        Me.removeListMappingButton.Name = "removeListMappingButton"
         Me.clearListMappingsButton.Name = "clearListMappingsButton"
         Me.btnRemoveEntry.Name = "btnRemoveEntry"
         Me.btnEditEntry.Name = "btnEditEntry"
@@ -341,7 +375,6 @@ Partial Class MappingSettingsForm
         Me.EditNodeButton.Name = "EditNodeButton"
         Me.AddTemplateButton.Name = "AddTemplateButton"
         Me.AddColumnRowButton.Name = "AddColumnRowButton"
-        Me.saveListMappingButton.Name = "saveListMappingButton"
         Me.configureButton.Name = "configureButton"
         Me.btnSaveEntry.Name = "btnSaveEntry"
         Me.addButton3.Name = "addButton3"
@@ -473,23 +506,17 @@ Partial Class MappingSettingsForm
         Me.SelectionListView.Size = New System.Drawing.Size(160, 90)
         Me.RecentListView.Size = New System.Drawing.Size(160, 90)
         Me.HistoryListView.Size = New System.Drawing.Size(160, 90)
-        Me.SourceListView.Size = New System.Drawing.Size(160, 90)
-        Me.TargetListView.Size = New System.Drawing.Size(160, 90)
         Me.DetailTextBox.Size = New System.Drawing.Size(160, 23)
         Me.SearchTextBox.Size = New System.Drawing.Size(160, 23)
         Me.FilterTextBox.Size = New System.Drawing.Size(160, 23)
-        Me.UrlTextBox.Size = New System.Drawing.Size(160, 23)
-        Me.PasswordTextBox.Size = New System.Drawing.Size(160, 23)
         Me.FirstLinkLabel.Size = New System.Drawing.Size(160, 23)
         Me.SecondLinkLabel.Size = New System.Drawing.Size(160, 23)
         Me.HistoryPanel.Size = New System.Drawing.Size(160, 90)
         Me.ContentHostPanel.Size = New System.Drawing.Size(160, 90)
-        Me.ButtonPanel.Size = New System.Drawing.Size(160, 90)
-        Me.ListPanel.Size = New System.Drawing.Size(160, 90)
         Me.SiteComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ListComboBox.Size = New System.Drawing.Size(160, 23)
         Me.ModeComboBox.Size = New System.Drawing.Size(160, 23)
-        Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.SourceListView, Me.TargetListView, Me.UrlTextBox, Me.PasswordTextBox, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel, Me.ButtonPanel, Me.ListPanel, Me.SiteComboBox, Me.ListComboBox})
+        Me.ExtrasRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ItemsListView, Me.SelectionListView, Me.RecentListView, Me.HistoryListView, Me.FirstLinkLabel, Me.SecondLinkLabel, Me.HistoryPanel, Me.ContentHostPanel})
         Me.DefaultTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.PropertiesGrid, Me.mappingGrid, Me.ItemsGrid, Me.SecondContentHostPanel, Me.DefaultTabPageRow, Me.ExtrasRow, Me.MainToolStrip2})
         Me.MappingTabPage.Text = "Mapping"
         Me.MappingTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
@@ -532,12 +559,10 @@ Partial Class MappingSettingsForm
         Me.ColumnStoreTabPage.Text = "ColumnStore"
         Me.ColumnStoreTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.ColumnStoreTabPageRow.AutoSize = True
-        Me.textBoxSharePointColumn.Width = 160
-        Me.textBoxMetadataColumnName.Width = 160
-        Me.ColumnStoreTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.textBoxSharePointColumn, Me.textBoxMetadataColumnName})
+        Me.ColumnStoreTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ImportSharePointColumnsLink, Me.ImportMetadataColumnsLink})
         Me.sharePointColumnsTextBox.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.metadataColumnsTextBox.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.metadataColumnsTextBox.Visible = False
+        Me.metadataColumnsTextBox.Dock = System.Windows.Forms.DockStyle.Right
+        Me.metadataColumnsTextBox.Width = 300
         Me.sharePointColumnsTextBox.Multiline = True
         Me.metadataColumnsTextBox.Multiline = True
         Me.ColumnStoreTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.sharePointColumnsTextBox, Me.metadataColumnsTextBox, Me.ColumnStoreTabPageRow})
@@ -548,12 +573,12 @@ Partial Class MappingSettingsForm
         Me.EditColumnOptionButton.Text = "EditColumnOptionButton"
         Me.DeleteColumnOptionButton.AutoSize = True
         Me.DeleteColumnOptionButton.Text = "DeleteColumnOptionButton"
-        Me.removeColumnOptionButton.AutoSize = True
-        Me.removeColumnOptionButton.Text = "removeColumnOptionButton"
         Me.clearColumnOptionsButton.AutoSize = True
         Me.clearColumnOptionsButton.Text = "clearColumnOptionsButton"
-        Me.BulkAttributeTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.EditColumnOptionButton, Me.DeleteColumnOptionButton, Me.removeColumnOptionButton, Me.clearColumnOptionsButton})
+        Me.BulkAttributeTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ColumnOptionAddButton, Me.EditColumnOptionButton, Me.DeleteColumnOptionButton, Me.clearColumnOptionsButton})
         Me.UserMappingGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.UserMappingGrid.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.UserMappingGrid.AllowUserToAddRows = False
         Me.BulkAttributeTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.UserMappingGrid, Me.BulkAttributeTabPageRow})
         Me.ListTemplateTabPage.Text = "ListTemplate"
         Me.ListTemplateTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
@@ -564,21 +589,26 @@ Partial Class MappingSettingsForm
         Me.EditTemplateButton.Text = "EditTemplateButton"
         Me.DeleteTemplateButton.AutoSize = True
         Me.DeleteTemplateButton.Text = "DeleteTemplateButton"
-        Me.saveListMappingButton.AutoSize = True
-        Me.saveListMappingButton.Text = "saveListMappingButton"
-        Me.removeListMappingButton.AutoSize = True
-        Me.removeListMappingButton.Text = "removeListMappingButton"
         Me.clearListMappingsButton.AutoSize = True
         Me.clearListMappingsButton.Text = "clearListMappingsButton"
         Me.configureButton.AutoSize = True
         Me.configureButton.Text = "configureButton"
-        Me.ListTemplateTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.AddTemplateButton, Me.EditTemplateButton, Me.DeleteTemplateButton, Me.saveListMappingButton, Me.removeListMappingButton, Me.clearListMappingsButton, Me.configureButton})
+        Me.ListTemplateTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.ListComboBox, Me.SiteComboBox, Me.AddTemplateButton, Me.EditTemplateButton, Me.DeleteTemplateButton, Me.clearListMappingsButton, Me.configureButton})
         Me.TemplateGrid.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.listMappingGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        ' The list template pairs: the table's columns are the names the add writes (keyed on the source template, as
+        ' its Find takes it); the grid's columns the names the save reads its cells by.
+        Me.listMappingTable.Columns.Add(ExportWizard.Strings2.dny(), GetType(String))
+        Me.listMappingTable.Columns.Add(ExportWizard.Strings2.dob(), GetType(String))
+        Me.listMappingTable.PrimaryKey = New System.Data.DataColumn() {Me.listMappingTable.Columns(ExportWizard.Strings2.dny())}
+        Me.TemplateGrid.AutoGenerateColumns = False
+        Me.TemplateGrid.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.TemplateGrid.AllowUserToAddRows = False
+        Me.TemplateGrid.Columns.Add(New System.Windows.Forms.DataGridViewTextBoxColumn With {.Name = ExportWizard.Strings2.SourceTemplateColumn(), .DataPropertyName = ExportWizard.Strings2.dny()})
+        Me.TemplateGrid.Columns.Add(New System.Windows.Forms.DataGridViewTextBoxColumn With {.Name = ExportWizard.Strings2.TargetTemplateColumn(), .DataPropertyName = ExportWizard.Strings2.dob()})
+        Me.TemplateGrid.DataSource = Me.listMappingTable
         Me.listsListView.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.listMappingGrid.Visible = False
         Me.listsListView.Visible = False
-        Me.ListTemplateTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.TemplateGrid, Me.listMappingGrid, Me.listsListView, Me.ListTemplateTabPageRow})
+        Me.ListTemplateTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.TemplateGrid, Me.listsListView, Me.ListTemplateTabPageRow})
         Me.SelectNodeTabPage.Text = "SelectNode"
         Me.SelectNodeTabPageRow.Dock = System.Windows.Forms.DockStyle.Top
         Me.SelectNodeTabPageRow.AutoSize = True
@@ -593,9 +623,24 @@ Partial Class MappingSettingsForm
         Me.addButton3.Text = "addButton3"
         Me.PermissionTabPageRow.Controls.AddRange(New System.Windows.Forms.Control() {Me.addButton2, Me.addButton3})
         Me.uwvView.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Lsview.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Lsview.Visible = False
-        Me.PermissionTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.uwvView, Me.Lsview, Me.PermissionTabPageRow})
+        ' the permission pairs: the first list's checked names fill the first box, the second list's the second box
+        Me.TargetListView.Bounds = New System.Drawing.Rectangle(4, 4, 200, 90)
+        Me.PasswordTextBox.Bounds = New System.Drawing.Rectangle(4, 98, 200, 23)
+        Me.SourceListView.Bounds = New System.Drawing.Rectangle(212, 4, 200, 90)
+        Me.UrlTextBox.Bounds = New System.Drawing.Rectangle(212, 98, 200, 23)
+        Me.TargetListView.CheckBoxes = True
+        Me.SourceListView.CheckBoxes = True
+        Me.ListPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ListPanel.Height = 126
+        Me.ListPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.TargetListView, Me.PasswordTextBox, Me.SourceListView, Me.UrlTextBox})
+        Me.ButtonPanel.Dock = System.Windows.Forms.DockStyle.Top
+        Me.ButtonPanel.Height = 32
+        Me.ButtonPanel.Controls.AddRange(New System.Windows.Forms.Control() {Me.PermissionAddButton, Me.PermissionRemoveButton, Me.PermissionClearButton})
+        Me.SiteListGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SiteListGrid.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.SiteListGrid.AllowUserToAddRows = False
+        Me.uwvView.Visible = False
+        Me.PermissionTabPage.Controls.AddRange(New System.Windows.Forms.Control() {Me.SiteListGrid, Me.uwvView, Me.ButtonPanel, Me.ListPanel, Me.PermissionTabPageRow})
         Me.SettingsTabControl.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.DomainTabPage, Me.UserTabPage, Me.DefaultTabPage, Me.MappingTabPage, Me.BcsTabPage, Me.SettingsTab, Me.ColumnStoreTabPage, Me.BulkAttributeTabPage, Me.ListTemplateTabPage, Me.SelectNodeTabPage, Me.PermissionTabPage})
         '
         ' the lists' views
@@ -664,6 +709,26 @@ Partial Class MappingSettingsForm
         AddHandler Me.btnRemoveEntry.Click, AddressOf Me.OnResetClick
         AddHandler Me.MetadataListView.MouseDoubleClick, AddressOf Me.OnGroupMouseClick
         AddHandler Me.MetadataListView.KeyDown, AddressOf Me.OnKeyDown
+        AddHandler Me.PermissionAddButton.Click, AddressOf Me.OnAddClick
+        AddHandler Me.PermissionRemoveButton.Click, AddressOf Me.OnRemoveClick
+        AddHandler Me.PermissionClearButton.Click, AddressOf Me.OnClearClick
+        AddHandler Me.TargetListView.ItemChecked, AddressOf Me.OnFirstListItemChecked
+        AddHandler Me.SourceListView.ItemChecked, AddressOf Me.OnSecondListItemChecked
+        AddHandler Me.TargetListView.ItemSelectionChanged, AddressOf Me.OnFirstListItemSelectionChanged
+        AddHandler Me.SourceListView.ItemSelectionChanged, AddressOf Me.OnSecondListItemSelectionChanged
+        AddHandler Me.ColumnOptionAddButton.Click, AddressOf Me.AddColumnOption
+        AddHandler Me.DeleteColumnOptionButton.Click, AddressOf Me.RemoveColumnOption
+        AddHandler Me.clearColumnOptionsButton.Click, AddressOf Me.ClearColumnOptions
+        AddHandler Me.ListComboBox.KeyPress, AddressOf Me.OnSearchKeyPress
+        AddHandler Me.listsListView.SelectedIndexChanged, AddressOf Me.OnListSelectionChanged
+        AddHandler Me.AddTemplateButton.Click, AddressOf Me.SaveMapping
+        AddHandler Me.EditTemplateButton.Click, AddressOf Me.BeginEditMapping
+        AddHandler Me.DeleteTemplateButton.Click, AddressOf Me.RemoveMapping
+        AddHandler Me.clearListMappingsButton.Click, AddressOf Me.ClearMappings
+        AddHandler Me.sharePointColumnsTextBox.TextChanged, AddressOf Me.ApplyColumnLists
+        AddHandler Me.metadataColumnsTextBox.TextChanged, AddressOf Me.ApplyColumnLists
+        AddHandler Me.ImportSharePointColumnsLink.LinkClicked, AddressOf Me.ImportSharePointColumns
+        AddHandler Me.ImportMetadataColumnsLink.LinkClicked, AddressOf Me.ImportMetadataColumns
     End Sub
 
 End Class

@@ -111,19 +111,61 @@ Namespace ActivityLogExport
         Private currentListTemplateOptions As ListTemplateOptionsManager
         Private currentTemplateOptions As ListTemplateOptionsManager
         Private columnStore As Pelvera.XPlica.ColumnStoreManager
-        Private columnMappingStore As Pelvera.XPlica.ColumnStoreManager
+        ' The column store page's store: the one the root's select retrieves is the one its boxes rebuild and save.
+        Private Property columnMappingStore As Pelvera.XPlica.ColumnStoreManager
+            Get
+                Return columnStore
+            End Get
+            Set(ByVal value As Pelvera.XPlica.ColumnStoreManager)
+                columnStore = value
+            End Set
+        End Property
         Private columnSource As AppHost.DataSourceHelper
 
         ' The grids' tables.
         Private itemTable As DataTable
         Private listMappingTable As New DataTable
-        Private templateTable As New DataTable
-        Private permissionTable As New DataTable
+        ' The list template page's pairs under the name the template's load fills.
+        Private ReadOnly Property templateTable As DataTable
+            Get
+                Return listMappingTable
+            End Get
+        End Property
+        ' The permission page's pairs (its grid's table, siteTable) under the names the load, the new template's
+        ' rows, the add and the save use; each reads and writes them by position (the source, then the target, the key).
+        Private ReadOnly Property permissionTable As DataTable
+            Get
+                Return siteTable
+            End Get
+        End Property
+        Private ReadOnly Property dtObjectsList As DataTable
+            Get
+                Return siteTable
+            End Get
+        End Property
+        Private ReadOnly Property filterTable As DataTable
+            Get
+                Return siteTable
+            End Get
+        End Property
+        Private ReadOnly Property spView As DataTable
+            Get
+                Return siteTable
+            End Get
+        End Property
         Private columnRowTable As New DataTable
-        Private columnOptionTable As New DataTable
-        Private columnOptionsTable As New DataTable
-        Private dtObjectsList As New DataTable
-        Private filterTable As New DataTable
+        ' The bulk attribute page's column options (its grid's table, userMappingTable) under the names the load, the add,
+        ' the remove and the clear use.
+        Private ReadOnly Property columnOptionTable As DataTable
+            Get
+                Return userMappingTable
+            End Get
+        End Property
+        Private ReadOnly Property columnOptionsTable As DataTable
+            Get
+                Return userMappingTable
+            End Get
+        End Property
         ' The domain page's table (its grid's, keyed on the target) and the user page's (keyed on the source) under
         ' the names the load, the add and the save use.
         Private ReadOnly Property mappingTable As DataTable
@@ -162,7 +204,6 @@ Namespace ActivityLogExport
                 targetTable = value
             End Set
         End Property
-        Private spView As New DataTable
         Private currentColumnRow As DataRow
         Private reportBuilder As StringBuilder
 
@@ -191,7 +232,15 @@ Namespace ActivityLogExport
         Private columnOptionsChanged As Boolean
         Private isAdministratorViewChanged As Boolean
         Private modifiedFlag As Boolean
-        Private metadataColumnLoading As Boolean
+        ' Set while the column store page's boxes are filled (the flag ApplyColumnLists reads as isLoading).
+        Private Property metadataColumnLoading As Boolean
+            Get
+                Return isLoading
+            End Get
+            Set(ByVal value As Boolean)
+                isLoading = value
+            End Set
+        End Property
         Private XMLNeedToSave As Boolean
         Private IsDeleteMapping As Boolean
         Private entriesChanged As Boolean
