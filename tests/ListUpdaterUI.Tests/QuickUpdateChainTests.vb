@@ -85,6 +85,8 @@ Public Class QuickUpdateChainTests
                                     If tree.Nodes.Count > 0 AndAlso tree.SelectedNode Is Nothing Then tree.SelectedNode = tree.Nodes(0)
                                     If entries.Items.Count = 0 AndAlso ticks < 50 Then Return
                                     shown.Add("tree " & tree.Nodes(0).Text & " " & entries.Items(0).Text)
+                                    ' The opened list's views fill the picker's view menu.
+                                    shown.Add("views " & String.Join(",", Field(Of ContextMenuStrip)(picker, "SourceViewList").Items.Cast(Of ToolStripItem)().Select(Function(item) item.Text)))
                                     state = 10
                                     Field(Of Button)(picker, "OK_Button").PerformClick()
                                 ElseIf state = 1 AndAlso values IsNot Nothing Then
@@ -139,7 +141,7 @@ Public Class QuickUpdateChainTests
                 Dim saved As String = File.ReadAllText(Path.Combine(Pelvera.DMS.TaskManager.TasksFolderPath, "QuickItems", "Details.XML"))
                 shown.Add("site " & (saved.Contains(web.Url) AndAlso saved.Contains("TEST\admin")))
             End Sub)
-        Assert.Equal({"ItemUpdateView new True", "picker /sites/updater Projects", "picked list True", "tree Projects Alpha", "values True", "people People Picker Dialog", "UpdateConditionsDialog", "finish True", "saved True", "site True"}, shown)
+        Assert.Equal({"ItemUpdateView new True", "picker /sites/updater Projects", "picked list True", "tree Projects Alpha", "views All Items", "values True", "people People Picker Dialog", "UpdateConditionsDialog", "finish True", "saved True", "site True"}, shown)
     End Sub
 
     Private Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T

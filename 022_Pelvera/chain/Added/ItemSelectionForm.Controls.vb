@@ -23,7 +23,15 @@ Namespace Pelvera.DocKIT.AllList.UI
 
         ''' <summary>The chosen view of the shown list: its details, id and whether it is the list's default view.</summary>
         Public Property ViewListInfo As ViewDetail
+        ''' <summary>The chosen view's id: the tree lists the list's items through it (its ViewID).</summary>
         Public Property ViewListId As Guid
+            Get
+                Return ViewID
+            End Get
+            Set(ByVal value As Guid)
+                ViewID = value
+            End Set
+        End Property
         Public Property IncludeAllItems As Boolean
 
         ''' <summary>The web or folder whose tree is shown.</summary>
@@ -48,6 +56,11 @@ Namespace Pelvera.DocKIT.AllList.UI
 
         Protected Overridable Sub OnViewListLoaded(ByVal e As ViewListLoadedEventArgs)
             RaiseEvent ViewListLoaded(Me, e)
+        End Sub
+
+        ''' <summary>The views of the list that the tree has opened (its browser's ListChange) go to the view menu.</summary>
+        Private Sub OnBrowserListChange(ByVal sender As Object, ByVal e As Pelvera.Dockit.AllList.UIManagement.ViewListChangeEventArgs) Handles MyBase.ListChange
+            OnViewListLoaded(New ViewListLoadedEventArgs(e.ViewList.Select(Function(view) New ViewDetail With {.Title = view.Title, .Id = view.Id})))
         End Sub
 
     End Class
