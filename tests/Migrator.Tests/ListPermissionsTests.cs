@@ -55,7 +55,7 @@ namespace Migrator.Tests
         }
 
         /// <summary>A web as the task's connection leaves it (the test begins behind 032's request-parity check).</summary>
-        private static SPWeb ConnectWeb(string url)
+        internal static SPWeb ConnectWeb(string url)
         {
             HttpRequestManager manager = (HttpRequestManager)Activator.CreateInstance(typeof(HttpRequestManager), true);
             Action<string, object> set = (name, value) => typeof(HttpRequestManager).GetField(name, Flags).SetValue(manager, value);

@@ -243,10 +243,12 @@ namespace Pelvera.Common.ActiveDirectory { }
 namespace Pelvera.Common.CSOM.Utilities { }
 namespace Pelvera.Common.Collections { }
 namespace Pelvera.Common.Cryptography { }
+namespace Pelvera.Common.DataProvider { }
 namespace Pelvera.Common.Diagnostics { }
 namespace Pelvera.Common.Exceptions { }
 namespace Pelvera.Common.Hashing { }
 namespace Pelvera.Common.Logging { }
+namespace Pelvera.Common.Web { }
 namespace Pelvera.Common.XPlica { }
 namespace Pelvera.Common.XPlica.Logger { }
 namespace Pelvera.DMS.Authentication { }

@@ -9,6 +9,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         ChangedOnYesterday,
         ChangedOnToday,
         LastOneWeek,
-        LastTwoWeek
+        LastTwoWeek,
+        // .4.2's name of the current week (IdentifyDateRange).
+        ChangedThisWeek = WithinThisWeek
     }
 }

@@ -445,6 +445,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return prepareItemExportSuccess;
         }       
 
+        // This version's runner itself (its constructor, the TaskRunnerBase overrides PerformExecute/OnBeforeExecute/OnExecute/
+        // PerformRunner that the main version's base does not declare, and the steps they run over its own object wrappers, batch
+        // and lookup files): the main version's run is TaskRunnerCore.55's RunTask; when the main set is built
+        // (MAIN_TASKRUNNERCORE), this stays out.
+#if !MAIN_TASKRUNNERCORE
         #region "TaskRunnerCore Constructor"
         /// <summary>
         /// Every string field starts as empty or a fixed constant and every date as Now or
@@ -1120,5 +1125,6 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
         }
         #endregion
+#endif
     }
 }
