@@ -103,11 +103,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             return prepareWebExportSuccess;
         }
 
+        // The object's values serve only its level's rule row: they are read (from the server, some of them) when that
+        // level's rules are on.
         private void initSPListFolderItem(W.SPList list)
         {
             ruleSourceList = list != null ? list.List : null;
             depth = 0;
-            if (ruleSourceList != null)
+            if (ruleSourceList != null && _TaskDefinition.ListRuleSettings.ApplyMigrationCondition)
             {
                 parentListTitle = ruleSourceList.Title;
                 absoluteUrl = ruleSourceList.AbsoluteUrl;
@@ -118,7 +120,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private void initFileAndFolderBasicParameters(W.SPFolder folder, bool isFile)
         {
             R.SPFolder source = folder != null ? folder.Folder : null;
-            if (source == null)
+            if (source == null || !_TaskDefinition.FolderRuleSettings.ApplyMigrationCondition)
             {
                 return;
             }
@@ -139,7 +141,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private void initItemBasicParameters(W.SPFile file)
         {
             R.SPFile source = file != null ? file.File : null;
-            if (source == null)
+            if (source == null || !_TaskDefinition.ItemRuleSettings.ApplyMigrationCondition)
             {
                 return;
             }
@@ -151,7 +153,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private void initListItemBasicParameters(W.SPListItem item)
         {
             R.SPListItem source = item != null ? item.Item : null;
-            if (source == null)
+            if (source == null || !_TaskDefinition.ItemRuleSettings.ApplyMigrationCondition)
             {
                 return;
             }
