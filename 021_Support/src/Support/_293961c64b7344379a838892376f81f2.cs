@@ -112,6 +112,10 @@ namespace Pelvera.DocKIT.AllList
         InCompleteByCancellation = ByCancellation,
         UserCancelled = ByCancellation,
         IncompleteByLimit = ByEvalLimit,
-        EvalLimitReached = ByEvalLimit
+        EvalLimitReached = ByEvalLimit,
+        // As the list updater engine names them (023 TaskRunnerCore.6 RunTask).
+        RunCompleted = Completed,
+        IncompleteByEvalLimit = ByEvalLimit,
+        IncompleteByCancellation = ByCancellation
     }
 }

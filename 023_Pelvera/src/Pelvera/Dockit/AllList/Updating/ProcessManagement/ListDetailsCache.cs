@@ -3,7 +3,7 @@ using System.Data;
 using System.Linq;
 using System.Collections.Generic;
 using System.Collections.Specialized;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.Dockit.AllList.Updating.Model;
 using Pelvera.DMS;
 using Pelvera.DMS.Controls;

@@ -26,7 +26,7 @@ using Pelvera.SharePoint.Remoting.ContentTypeOperations;
 using Pelvera.SharePoint.Remoting.SiteOperations;
 using Pelvera.SharePoint.Remoting.ContentManagement;
 using Pelvera.SharePoint.Remoting.UserOperations;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.Windows.Application.Serialization.Exceptions;
 using Pelvera.Windows.Application.Text;
 using Pelvera.Dockit.AllList.Updating.ListManagement;

@@ -16,13 +16,14 @@ using Pelvera.SharePoint.Remoting.ObjectModel;
 using Pelvera.Dockit.AllList.Updating.ListManagement;
 using Pelvera.Dockit.AllList.Updating.PersistentObject;
 using Pelvera.Dockit.AllList.Updating.ProcessManagement;
-using Pelvera.Dockit.AllList.Updating.Schema;
+using Pelvera.DocKIT.AllList.Updating.Schema;
 
 using Pelvera.XPlica.Exporting;
 
 using Pelvera.Windows.Application.Text;
 using Pelvera.Windows.Application.Usage;
 using Pelvera.Windows.Application.Logging;
+using TaskRunnerStatusUpdateEventSource = Pelvera.DocKIT.TaskRunnerStatusUpdateEventSource;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {

@@ -8,7 +8,7 @@ using Pelvera.SharePoint.Remoting.ListManagement;
 using Pelvera.Dockit.AllList.Updating.FormManagement;
 using System.Data.OleDb;
 using System.Xml.XPath;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.Windows.Application.Text;
 using Pelvera.Windows.Application.Logging.ActivityLog;
 using Pelvera.Windows.Application;

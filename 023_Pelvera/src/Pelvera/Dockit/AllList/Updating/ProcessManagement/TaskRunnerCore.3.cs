@@ -24,7 +24,8 @@ using Pelvera.XPlica.Exporting.XPlicaUser12;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using Pelvera.XPlica.Exporting.XPlicaAlert12;
 using Pelvera.Dockit.AllList.Updating.ListManagement;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
+using TaskRunnerStatusUpdateEventSource = Pelvera.DocKIT.TaskRunnerStatusUpdateEventSource;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {

@@ -6,18 +6,16 @@ using Pelvera.Windows.Application.Logging;
 using System.IO;
 using Pelvera.Windows.Application.UI;
 using System.Web.Services.Protocols;
-using Pelvera.SharePoint.Remoting.Field;
-using Pelvera.SharePoint.Remoting.Field.TypeInfo;
 using Pelvera.Dockit.AllList.Updating.Model;
 using System.Xml.Serialization;
 using Pelvera.XPlica.Exporting.SOM;
 using Pelvera.Windows.Application;
 using Pelvera.Windows.Application.Usage;
-using Pelvera.SharePoint.Remoting.List;
 using Pelvera.DMS.Controls;
 using System.Text.RegularExpressions;
 using System.Data;
 using System.Linq;
+using RunTaskResult = Pelvera.DocKIT.AllList.RunTaskResult;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {

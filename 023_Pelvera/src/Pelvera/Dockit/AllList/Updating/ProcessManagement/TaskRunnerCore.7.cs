@@ -11,7 +11,7 @@ using Pelvera.Dockit.AllList.Updating.Model;
 using Pelvera.DMS;
 using Pelvera.DMS.AllList;
 using Pelvera.SharePoint.Remoting.RequestManagement;
-using Pelvera.Windows.Application.Logging.ErrorLog;
+using ErrorLog = Pelvera.Windows.Application.Logging.ErrorLog;
 using Pelvera.XPlica.Exporting;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
