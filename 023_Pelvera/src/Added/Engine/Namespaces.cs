@@ -3,6 +3,8 @@
 // references holds (as 018's Added/Namespaces.cs does for its engine). Using lines mended instead:
 // - Pelvera.SharePoint.Remoting.Field, .Field.TypeInfo and .List (TaskRunnerCore.6): Field and List are types of the
 //   object model, so those three lines are dropped;
+// - Pelvera.Dockit.AllList.Updating.Lookup and .Lookup.LookupBatchClient (TaskRunnerCore.5): a namespace Lookup there
+//   would hide the type Lookup that .9 names by its alias, so those two lines are dropped;
 // - Pelvera.Dockit.AllList.Updating.Schema and its *TableAdapters (TaskRunnerCore.cs, .17): pointed at 023's built
 //   Pelvera.DocKIT.AllList.Updating.Schema, whose TableAdapters namespaces stand at the end here;
 // - Pelvera.Windows.Application.Logging.ErrorLog (ListDetailsCache, TaskRunnerCore.2/.3/.7/.12): a type of 017 that
@@ -33,8 +35,6 @@ namespace Pelvera.Dockit.AllList.Updating.Forms { }
 namespace Pelvera.Dockit.AllList.Updating.Instrumentation { }
 namespace Pelvera.Dockit.AllList.Updating.Instrumentation.DataAccess { }
 namespace Pelvera.Dockit.AllList.Updating.ItemManagement { }
-namespace Pelvera.Dockit.AllList.Updating.Lookup { }
-namespace Pelvera.Dockit.AllList.Updating.Lookup.LookupBatchClient { }
 namespace Pelvera.Dockit.AllList.Updating.PersistentObject { }
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement.Outlook { }
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement.RemoteManagement { }

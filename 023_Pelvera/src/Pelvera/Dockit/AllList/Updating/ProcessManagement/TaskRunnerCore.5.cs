@@ -4,8 +4,6 @@ using System.Text.RegularExpressions;
 using Pelvera.Dockit.AllList.Exporting.ExportManagement;
 using Pelvera.Dockit.AllList.Updating.Instrumentation;
 using Pelvera.Dockit.AllList.Updating.Instrumentation.DataAccess;
-using Pelvera.Dockit.AllList.Updating.Lookup;
-using Pelvera.Dockit.AllList.Updating.Lookup.LookupBatchClient;
 using Pelvera.Dockit.AllList.Updating.Model;
 using Pelvera.DMS;
 using Pelvera.Utility;
