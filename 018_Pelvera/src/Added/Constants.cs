@@ -19,6 +19,8 @@ namespace Pelvera.XPlica.Exporting
         public const string ListManagementToSharePoint = nameof(ListManagementToSharePoint);
         public const string SharePointToListManagement = nameof(SharePointToListManagement);
         public const string Import = nameof(Import);
+        // The type 023's list updater engine (TaskRunnerCore.11) compares its task's type with.
+        public const string DOCKIT_TO_PORTAL = nameof(DOCKIT_TO_PORTAL);
     }
 
     /// <summary>Texts of the user interface that the engine's log lines carry (placeholders holding their own names).</summary>
