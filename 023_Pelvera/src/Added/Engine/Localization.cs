@@ -1,6 +1,6 @@
-// Localization: the engine's progress, action and error texts (TaskRunnerCore.4, the update process and its action
-// names), and StringResources, Strings, StringHelper: the log and section texts of TaskRunnerCore.18/.cs and the path
-// separators of .5.
+// Localization: the engine's progress, action and error texts (TaskRunnerCore.4: the update process and its action
+// names; New_Folder is the batch file column the UpdateRunner reads, BatchFileFields.New_Folder), and StringResources,
+// Strings, StringHelper: the log and section texts of TaskRunnerCore.18/.cs and the path separators of .5.
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint
 // protocol states the text (separators, SharePoint type names, date formats) carry it.
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
@@ -45,7 +45,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal static string LinkTitleNoMenu => nameof(LinkTitleNoMenu);
         internal static string LinkTitle_For_Title_Column_Not_Supported_In_Import => nameof(LinkTitle_For_Title_Column_Not_Supported_In_Import);
         internal static string Name => nameof(Name);
-        internal static string New_Folder => nameof(New_Folder);
+        internal static string New_Folder => Pelvera.DocKIT.AllList.Updating.MigrationSettings.LocalizedResStrings.Current.BatchFileFields.New_Folder;
         internal static string New_Name => nameof(New_Name);
         internal static string NotComplete => nameof(NotComplete);
         internal static string NotCompleteByLimit => nameof(NotCompleteByLimit);
