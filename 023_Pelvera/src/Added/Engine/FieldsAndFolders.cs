@@ -1,0 +1,251 @@
+// The engine's remaining list objects: SPMField (TaskRunnerCore.11), SPField and SPRemoteObject/SPFolderItem
+// (TaskRunner.Core's business-data and taxonomy values), SPFileItemProperties/SPTargetFolder/SPListDetails
+// (TaskRunner.Sharepoint.Core's system data), SharePointFolder (.14), SharePointList (.6), FolderInfo (.13),
+// ClientSafeSPFolder (.7). Fields and folders of the destination list over the engine's Field and the client
+// library's folder. Missing from the first commit.
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using Csom = Microsoft.SharePoint.Client;
+
+namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
+{
+    /// <summary>A destination column mapped from a source column (TaskRunnerCore.11).</summary>
+    internal class SPMField : Field
+    {
+        /// <summary>The source column's display name.</summary>
+        public string SPDisplayName { get; set; }
+
+        public string GetTargetFieldName() { return TargetInternalName ?? InternalName; }
+        public string GetSPType() { return TypeAsString; }
+        public SPMFieldType GetSPFieldType() { return new SPMFieldType(this); }
+
+        /// <summary>Turns a value into the form the column stores; returns an error message, empty when it converts.</summary>
+        public string ConvertToNativeStoreFormat(string value, ref string compiledValue, ref string typeName, bool isFolder)
+        {
+            typeName = TypeAsString;
+            if (string.IsNullOrEmpty(value))
+            {
+                compiledValue = string.Empty;
+                return string.Empty;
+            }
+            switch (TypeAsString)
+            {
+                case "DateTime":
+                    DateTime date;
+                    if (!DateTime.TryParse(value, CultureInfo.GetCultureInfo(CultureLCID > 0 ? CultureLCID : 1033), DateTimeStyles.None, out date))
+                    {
+                        return "'" + value + "' is not a date.";
+                    }
+                    compiledValue = date.ToString("s", CultureInfo.InvariantCulture);
+                    return string.Empty;
+                case "Number":
+                case "Currency":
+                    double number;
+                    if (!double.TryParse(value, NumberStyles.Any, CultureInfo.CurrentCulture, out number))
+                    {
+                        return "'" + value + "' is not a number.";
+                    }
+                    compiledValue = number.ToString(CultureInfo.InvariantCulture);
+                    return string.Empty;
+                case "Boolean":
+                    bool flag = value == "1" || string.Equals(value, "yes", StringComparison.OrdinalIgnoreCase) || string.Equals(value, "true", StringComparison.OrdinalIgnoreCase);
+                    compiledValue = flag ? "1" : "0";
+                    return string.Empty;
+                default:
+                    compiledValue = CompileMetadataValue(value);
+                    return string.Empty;
+            }
+        }
+    }
+
+    /// <summary>The date settings of a date column (calendar and culture its values are written in).</summary>
+    internal class SPMFieldType
+    {
+        private readonly SPMField _field;
+        internal SPMFieldType(SPMField field) { _field = field; }
+        public int GetCalendarType() { return 1; }
+        public int GetDatesCulture() { return _field.CultureLCID > 0 ? _field.CultureLCID : CultureInfo.CurrentCulture.LCID; }
+    }
+
+    /// <summary>An object of the destination (item or folder) whose business-data and taxonomy columns are set.</summary>
+    public class SPRemoteObject
+    {
+        private readonly Dictionary<string, string> _values = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+
+        public IDictionary<string, string> Values { get { return _values; } }
+
+        public void SetValue(string internalName, string value) { _values[internalName] = value; }
+    }
+
+    /// <summary>A folder of the destination; ChannelFolderUrl is its URL.</summary>
+    public class SPFolderItem : SPRemoteObject
+    {
+        public string ChannelFolderUrl { get; set; }
+    }
+
+    /// <summary>The system values (dates, users, approval) of an imported file.</summary>
+    public class SPFileItemProperties : SPRemoteObject
+    {
+        public string Url { get; set; }
+    }
+
+    /// <summary>The destination folder whose system values are written after the import.</summary>
+    public class SPTargetFolder
+    {
+        public string SharePointFolder { get; set; }
+        public bool IsImportRequired { get; set; }
+    }
+
+    /// <summary>The settings of the destination list that decide which system values are written.</summary>
+    public class SPListDetails
+    {
+        public bool IsContentApprovalEnabled { get; set; }
+    }
+
+    /// <summary>A destination folder whose created/modified dates TaskRunnerCore.14 writes.</summary>
+    public class SharePointFolder
+    {
+        private readonly Csom.Folder _folder;
+        private readonly Pelvera.Dockit.AllList.Updating.ListManagement.ListFolder _item;
+
+        public SharePointFolder(Csom.Folder folder)
+        {
+            _folder = folder;
+            _item = new Pelvera.Dockit.AllList.Updating.ListManagement.ListFolder(folder.ListItemAllFields);
+        }
+
+        public DateTime GetCreatedDate() { return _folder.TimeCreated; }
+        public DateTime GetLastModifiedDate() { return _folder.TimeLastModified; }
+        public FolderBaseType GetBaseType() { return new FolderBaseType(_folder.ListItemAllFields.ParentList.BaseType == Csom.BaseType.DocumentLibrary); }
+        public SharePointFolderItems GetListItems() { return new SharePointFolderItems(_item); }
+        public void SetSpecialFieldValue(string internalName, DateTimeKind kind) { _item.SetDateTimeKind(internalName, kind); }
+
+        /// <summary>Whether the folder is in a document library or a list.</summary>
+        public class FolderBaseType
+        {
+            private readonly bool _library;
+            internal FolderBaseType(bool library) { _library = library; }
+            public bool IsDocumentLibraryFolder() { return _library; }
+        }
+
+        /// <summary>The folder's own item, whose columns are set and then updated.</summary>
+        public class SharePointFolderItems
+        {
+            private readonly Pelvera.Dockit.AllList.Updating.ListManagement.ListFolder _item;
+            internal SharePointFolderItems(Pelvera.Dockit.AllList.Updating.ListManagement.ListFolder item) { _item = item; }
+            public void SetSpecificFieldValue(string internalName, object value) { _item.SetValue(internalName, value); }
+            public bool Update() { return _item.Update(); }
+        }
+    }
+
+    /// <summary>The destination list with the lookup settings the run gives it (TaskRunnerCore.6).</summary>
+    internal class SharePointList : Pelvera.SharePoint.Remoting.List
+    {
+        public object ButtonSettings { get; private set; }
+        public string DateFormat { get; private set; }
+        public string TimeFormat { get; private set; }
+        public int DefaultTaxonomyFetchCount { get; private set; }
+
+        public void SetButtonSettings(object settings) { ButtonSettings = settings; }
+        public void SetDateFormat(string format) { DateFormat = format; }
+        public void SetTimeFormat(string format) { TimeFormat = format; }
+        public void SetDefaultTaxonomyFetchCount(int count) { DefaultTaxonomyFetchCount = count; }
+    }
+
+    /// <summary>A destination folder that the rename action renames (TaskRunnerCore.13).</summary>
+    public class FolderInfo
+    {
+        private readonly Csom.Folder _folder;
+
+        public FolderInfo(Csom.Folder folder) { _folder = folder; }
+
+        public bool Rename(string newName)
+        {
+            Csom.ListItem item = _folder.ListItemAllFields;
+            item["FileLeafRef"] = newName;
+            item.Update();
+            item.Context.ExecuteQuery();
+            return true;
+        }
+    }
+
+    /// <summary>The destination folder whose items TaskRunnerCore.7 enumerates.</summary>
+    public class ClientSafeSPFolder
+    {
+        public string Url { get; set; }
+    }
+
+    /// <summary>An answer of the server that a request handler collects (TaskRunnerCore.18).</summary>
+    public class ServerResult
+    {
+        public string ServerRelativeUrl { get; set; }
+        public bool IsFolder { get; set; }
+    }
+}
+
+namespace Pelvera.Dockit.AllList.Updating.BdcResolveManagement
+{
+    /// <summary>A business-data column (or one of its secondary columns) whose value TaskRunner.Core resolves.</summary>
+    internal class SPField : Pelvera.Dockit.AllList.Updating.ProcessManagement.Field
+    {
+        public SPField()
+        {
+            ParentHashColumnCollection = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        }
+
+        public string FieldInternalName { get { return InternalName; } set { InternalName = value; } }
+        public string FieldTitle { get { return DisplayName; } set { DisplayName = value; } }
+        public string WSPInternalName { get; set; }
+        public string ListChannelFieldName { get; set; }
+        public string LobEntityName { get; set; }
+        public string LobNamespace { get; set; }
+        public SPField ParentField { get; set; }
+        public List<SPField> FieldCollection { get { return _children; } }
+        public Dictionary<string, string> ParentHashColumnCollection { get; private set; }
+
+        private readonly List<SPField> _children = new List<SPField>();
+
+        /// <summary>The value as the RPC interface takes a business-data column: the entity's encoded id.</summary>
+        public string GetRpcInternalName(string value)
+        {
+            return string.IsNullOrEmpty(value) ? string.Empty : value.Trim();
+        }
+    }
+}
+
+namespace Pelvera.DMS.AllList
+{
+    /// <summary>A folder of a destination list with its list and web (TaskRunnerCore.18's request handlers).</summary>
+    public interface IDListFolder : IDisposable
+    {
+        string Url { get; }
+        string RelativeUrl { get; }
+        DListInfo DList { get; }
+        DListWebInfo DListWeb { get; }
+    }
+
+    public class DListInfo
+    {
+        public Guid Guid { get; set; }
+        public int ItemCount { get; set; }
+    }
+
+    public class DListWebInfo
+    {
+        public string Url { get; set; }
+    }
+
+    /// <summary>The CAML query a request handler sends for a folder's items.</summary>
+    public class DListQuery
+    {
+        public DListQuery()
+        {
+            Query = string.Empty;
+        }
+
+        public string Query { get; set; }
+        public string ViewFields { get; set; }
+        public int RowLimit { get; set; }
+    }
+}

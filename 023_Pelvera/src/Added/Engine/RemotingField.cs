@@ -1,0 +1,152 @@
+// The engine's list and list field (ListDetailsCache, TaskRunnerCore.2/.6/.8/.15, TaskRunnerCore_2 name them as
+// Pelvera.SharePoint.Remoting.List/Field, ListManagement.Field and plain Field): one field class under those names,
+// the list holding its fields. Missing from the first commit.
+using System;
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.Linq;
+
+namespace Pelvera.SharePoint.Remoting
+{
+    /// <summary>A column of the destination list as the update engine reads and sets it.</summary>
+    internal class Field
+    {
+        public Field()
+        {
+            Choices = new StringCollection();
+            Guid = Guid.Empty;
+            InternalName = string.Empty;
+            DisplayName = string.Empty;
+            TypeAsString = string.Empty;
+            DefaultValue = string.Empty;
+        }
+
+        public string InternalName { get; set; }
+        public string Name { get { return InternalName; } set { InternalName = value; } }
+        public string DisplayName { get; set; }
+        public string Title { get { return DisplayName; } set { DisplayName = value; } }
+        public string TargetInternalName { get; set; }
+        public Guid Guid { get; set; }
+        public string TypeAsString { get; set; }
+        public string FieldType { get { return TypeAsString; } set { TypeAsString = value; } }
+        public string Type { get { return TypeAsString; } set { TypeAsString = value; } }
+        public bool Required { get; set; }
+        public string DefaultValue { get; set; }
+        public StringCollection Choices { get; private set; }
+        public bool SelectedForImport { get; set; }
+
+        // Lookup/reference columns whose values the engine caches locally.
+        public bool CacheLookupLocally { get; set; }
+        public bool CacheReferenceLocally { get; set; }
+
+        // Managed metadata columns.
+        public bool TaxonomyField { get { return TypeAsString.StartsWith("TaxonomyFieldType", StringComparison.OrdinalIgnoreCase); } }
+        public string MMSWSS_TermStoreId { get; set; }
+        public string RootTermGuid { get; set; }
+        public string RootTermLabel { get; set; }
+        public string TaxonomyFieldValueInternalName { get; set; }
+        public string OutTermLabelInternalName { get; set; }
+        public int CultureLCID { get; set; }
+        public bool AllowFillIn { get; set; }
+
+        /// <summary>The list this field belongs to.</summary>
+        public List ListInfo { get; set; }
+        /// <summary>The URL of the site that holds the list.</summary>
+        public string Site { get { return ListInfo != null ? ListInfo.SiteUrl : string.Empty; } }
+
+        public bool IsCachingRequired()
+        {
+            return CacheLookupLocally || CacheReferenceLocally;
+        }
+
+        /// <summary>Drops the cached lookup/reference values (the cache is filled again on the next use).</summary>
+        public void ForceCacheUnmounting()
+        {
+            _cachedValues.Clear();
+        }
+
+        private readonly Dictionary<string, string> _cachedValues = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+
+        /// <summary>True when a term that the term set does not hold may be written (an open term set).</summary>
+        public bool AllowsUnAvailableMetadataTermsUpdation()
+        {
+            return AllowFillIn;
+        }
+
+        /// <summary>The value as the column stores it: a choice is matched case-blind to the column's choice.</summary>
+        public string CompileMetadataValue(string value)
+        {
+            if (value == null)
+            {
+                return string.Empty;
+            }
+            string choice = Choices.Cast<string>().FirstOrDefault(c => string.Equals(c, value, StringComparison.OrdinalIgnoreCase));
+            return choice ?? value;
+        }
+
+        /// <summary>A term of a closed term set: the label under the root term, or empty when the set does not hold it.</summary>
+        public string ResolveClosedTermSetTerm(string term)
+        {
+            string compiled;
+            return _cachedValues.TryGetValue(term ?? string.Empty, out compiled) ? compiled : string.Empty;
+        }
+
+        /// <summary>Adds a known term (label → stored value) of this column.</summary>
+        public void Add(string label, string value)
+        {
+            _cachedValues[label] = value;
+        }
+
+        public override string ToString()
+        {
+            return InternalName;
+        }
+    }
+
+    /// <summary>The fields of a list; Load finds one by internal or display name.</summary>
+    internal class FieldCollection : List<Pelvera.Dockit.AllList.Updating.ProcessManagement.Field>
+    {
+        public Pelvera.Dockit.AllList.Updating.ProcessManagement.Field Load(string name)
+        {
+            return this.FirstOrDefault(f => string.Equals(f.InternalName, name, StringComparison.OrdinalIgnoreCase))
+                ?? this.FirstOrDefault(f => string.Equals(f.DisplayName, name, StringComparison.OrdinalIgnoreCase));
+        }
+    }
+
+    /// <summary>The destination list as the engine's list cache reads it.</summary>
+    internal class List
+    {
+        public List()
+        {
+            Fields = new FieldCollection();
+        }
+
+        public string SiteUrl { get; set; }
+        public string Title { get; set; }
+        public FieldCollection Fields { get; private set; }
+
+        public FieldCollection GetFields()
+        {
+            return Fields;
+        }
+    }
+}
+
+namespace Pelvera.Dockit.AllList.Updating.ListManagement
+{
+    /// <summary>The list field under the name TaskRunnerCore.2 gives it.</summary>
+    internal class Field : Pelvera.SharePoint.Remoting.Field
+    {
+    }
+}
+
+namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
+{
+    /// <summary>The list field under the plain name the engine's partials use (TaskRunnerCore.8/.15, TaskRunnerCore_2).</summary>
+    internal class Field : Pelvera.Dockit.AllList.Updating.ListManagement.Field
+    {
+    }
+}
+
+namespace RemoteObjectModel { }
+namespace RemoteObjectModel.Common { }
