@@ -206,10 +206,38 @@ namespace Pelvera.Dockit.AllList.Updating.BdcResolveManagement
 
         private readonly List<SPField> _children = new List<SPField>();
 
+        /// <summary>The connection of the destination list (its server type decides how values are written).</summary>
+        public FieldConnection DestinationRequestManager { get; set; }
+
+        /// <summary>The business-data entities whose identifier matches the value (read through the client library).</summary>
+        public Microsoft.BusinessData.MetadataModel.Collections.EntityInstanceCollection GetLobPropertySourceValues(string entityName, string value)
+        {
+            return _entityInstances(entityName, value);
+        }
+
+        /// <summary>Finds the entity instances of this column's external content type; set by the list that holds the column.</summary>
+        internal Func<string, string, Microsoft.BusinessData.MetadataModel.Collections.EntityInstanceCollection> _entityInstances = (entity, value) => null;
+
         /// <summary>The value as the RPC interface takes a business-data column: the entity's encoded id.</summary>
         public string GetRpcInternalName(string value)
         {
             return string.IsNullOrEmpty(value) ? string.Empty : value.Trim();
+        }
+    }
+
+    /// <summary>The connection a business-data column's list is reached through; ServerType is the server's version.</summary>
+    internal class FieldConnection
+    {
+        public FieldConnection(Pelvera.SharePoint.Remoting.SPVersionFamily serverType)
+        {
+            RequestManager = new ConnectionInfo { ServerType = serverType };
+        }
+
+        public ConnectionInfo RequestManager { get; private set; }
+
+        internal class ConnectionInfo
+        {
+            public Pelvera.SharePoint.Remoting.SPVersionFamily ServerType { get; set; }
         }
     }
 }

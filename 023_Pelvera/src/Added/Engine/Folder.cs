@@ -6,7 +6,7 @@ using Csom = Microsoft.SharePoint.Client;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
-    public class Folder : IDisposable
+    public partial class Folder : IDisposable
     {
         private Csom.Folder _folder;
         private readonly Csom.ClientContext _context;

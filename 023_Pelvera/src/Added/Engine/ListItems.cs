@@ -238,6 +238,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
             public object GetBaseObject() { return GetValue("_UIVersionString"); }
 
+            /// <summary>The server's version family (the client library answers for SharePoint 2013 and later).</summary>
+            public Pelvera.SharePoint.Remoting.SPVersionFamily GetServiceVersionFamily() { return Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013; }
+            public Pelvera.SharePoint.Remoting.SPVersionFamily GetDataModelInterfaceVersionFamily() { return GetServiceVersionFamily(); }
+
             /// <summary>Starts collecting changes; CommitChanges writes them in one update.</summary>
             public bool StartTransaction(bool keepTransaction)
             {

@@ -97,6 +97,32 @@ namespace Pelvera.SharePoint.Remoting
             _cachedValues[label] = value;
         }
 
+        public string GetInternalName()
+        {
+            return InternalName;
+        }
+
+        /// <summary>The column name an imported row's value is assigned under.</summary>
+        public string GetFieldMapping()
+        {
+            return InternalName;
+        }
+
+        /// <summary>Looks a value up for the column: the stored value and, for a lookup column, its id (empty when none).</summary>
+        public void EvaluateField(string value, ref string lookupId, ref string lookupValue, bool isMultiValue)
+        {
+            lookupValue = CompileMetadataValue(value);
+            string id;
+            lookupId = _cachedValues.TryGetValue(value ?? string.Empty, out id) ? id : string.Empty;
+        }
+
+        /// <summary>The column's name and the value as it stores it, for writing the value to an item.</summary>
+        public void CompileValue(string value, ref string attributeName, ref string attributeValue, bool isMultiValue)
+        {
+            attributeName = InternalName;
+            attributeValue = CompileMetadataValue(value);
+        }
+
         public override string ToString()
         {
             return InternalName;
@@ -124,10 +150,88 @@ namespace Pelvera.SharePoint.Remoting
         public string SiteUrl { get; set; }
         public string Title { get; set; }
         public FieldCollection Fields { get; private set; }
+        /// <summary>The task's settings for the list's source (how many terms a taxonomy lookup fetches).</summary>
+        public ListSourceSettings SourceField { get; set; }
+        /// <summary>The web of the list, through which the engine reaches the term store.</summary>
+        public ListWeb Web { get; set; }
 
         public FieldCollection GetFields()
         {
             return Fields;
+        }
+    }
+
+    internal class ListSourceSettings
+    {
+        public ListSourceSettings()
+        {
+            TaxonomyTermRowLimit = 100;
+        }
+
+        public int TaxonomyTermRowLimit { get; set; }
+    }
+
+    /// <summary>The web of the destination list: TargetDetails.TempSite.TermStoreManager reaches the site's keyword term store.</summary>
+    internal class ListWeb
+    {
+        public ListWeb(Microsoft.SharePoint.Client.ClientContext context)
+        {
+            TargetDetails = new WebTargetDetails(context);
+        }
+
+        public WebTargetDetails TargetDetails { get; private set; }
+
+        internal class WebTargetDetails
+        {
+            internal WebTargetDetails(Microsoft.SharePoint.Client.ClientContext context)
+            {
+                TempSite = new TargetSite(context);
+            }
+
+            public TargetSite TempSite { get; private set; }
+        }
+
+        internal class TargetSite
+        {
+            internal TargetSite(Microsoft.SharePoint.Client.ClientContext context)
+            {
+                TermStoreManager = new SiteTermStoreManager(context);
+            }
+
+            public SiteTermStoreManager TermStoreManager { get; private set; }
+        }
+
+        internal class SiteTermStoreManager
+        {
+            private readonly Microsoft.SharePoint.Client.ClientContext _context;
+            private TermStoreInfo _store;
+
+            internal SiteTermStoreManager(Microsoft.SharePoint.Client.ClientContext context)
+            {
+                _context = context;
+            }
+
+            /// <summary>The site's default keyword term store, loaded on first use.</summary>
+            public TermStoreInfo DefaultKeywordTermStore
+            {
+                get
+                {
+                    if (_store == null)
+                    {
+                        Microsoft.SharePoint.Client.Taxonomy.TermStore store = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore();
+                        _context.Load(store);
+                        _context.ExecuteQuery();
+                        _store = new TermStoreInfo { Guid = store.Id, Name = store.Name };
+                    }
+                    return _store;
+                }
+            }
+        }
+
+        internal class TermStoreInfo
+        {
+            public Guid Guid { get; set; }
+            public string Name { get; set; }
         }
     }
 }

@@ -1,0 +1,81 @@
+// Further objects of the engine's object model that its method bodies name: the answers its request handlers collect
+// (ListItemResult, DListItem, DListDocument: TaskRunnerCore.18), the user a login name resolves to (UserProperties:
+// TaskRunnerCore.15), the web whose root folder an action starts at (WebBase: .5), the folder contract of .4
+// (IRemoteFolder), and the field and object kinds .9/.12 and TaskRunner.Core tell apart. Missing from the first commit.
+using System;
+
+namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
+{
+    /// <summary>A list item or folder that a list request answered with.</summary>
+    public class ListItemResult : ServerResult
+    {
+        public string FileRef { get { return ServerRelativeUrl; } }
+        /// <summary>The folder the entry was found in.</summary>
+        public string CurrentFolder { get; set; }
+        /// <summary>For a folder, the number of items it holds.</summary>
+        public int ContentCount { get; set; }
+    }
+
+    /// <summary>A site user found by login name: its id and display name.</summary>
+    public class UserProperties
+    {
+        public int Id { get; set; }
+        public string Title { get; set; }
+    }
+
+    /// <summary>A web of the destination; an action on it starts at its root folder.</summary>
+    public class WebBase
+    {
+        private readonly Folder _rootFolder;
+
+        public WebBase(Folder rootFolder) { _rootFolder = rootFolder; }
+
+        public Folder GetRootFolder() { return _rootFolder; }
+    }
+
+    /// <summary>A destination folder as the document import (TaskRunnerCore.4) looks it up.</summary>
+    public interface IRemoteFolder : IDisposable
+    {
+        bool IsFolderAvailable();
+    }
+
+    public partial class Folder : IRemoteFolder
+    {
+        public bool IsFolderAvailable() { return IsFolder(); }
+    }
+
+    /// <summary>A column of the list found by internal name (TaskRunnerCore.12 writes the system dates to it).</summary>
+    internal class DrabedorListFields : Field
+    {
+    }
+
+    /// <summary>A managed metadata column of a document whose term did not resolve (TaskRunnerCore.9).</summary>
+    internal class SPDocumentSPField : Field
+    {
+    }
+
+    /// <summary>The taxonomy values of an item, set column by column (TaskRunner.Core).</summary>
+    public class TaxonomyMetadata : SPRemoteObject
+    {
+    }
+
+    /// <summary>A document of the destination whose business-data values are set (TaskRunner.Core).</summary>
+    public class SPDMSItem : SPRemoteObject
+    {
+    }
+}
+
+namespace Pelvera.DMS.AllList
+{
+    /// <summary>A list item a request handler ensured in the destination list.</summary>
+    public class DListItem
+    {
+        public string Url { get; set; }
+        public bool IsItem { get; set; }
+    }
+
+    /// <summary>A document a request handler ensured in the destination library.</summary>
+    public class DListDocument : DListItem
+    {
+    }
+}

@@ -1,0 +1,39 @@
+// The remote list, folder and field as the list updater's engine (023 TaskRunnerCore.16) reads and sets them: the
+// list's base type and template, a folder's column value, a field's title. Missing from the first commit.
+using Microsoft.SharePoint.Client;
+
+namespace Pelvera.DocKIT.AllList.Updating
+{
+    public partial class RemoteList
+    {
+        public BaseType GetBaseType()
+        {
+            return _list.BaseType;
+        }
+
+        public ListTemplateType GetListTemplateType()
+        {
+            return (ListTemplateType)_list.BaseTemplate;
+        }
+    }
+
+    public partial class RemoteFolder
+    {
+        /// <summary>Stages a column value of the folder; SetMetadata writes it.</summary>
+        public void SetFieldValue(string internalName, string value)
+        {
+            Metadata[internalName] = value;
+        }
+    }
+}
+
+namespace __n9571a7e38acef1757c493517
+{
+    public partial class __nd840af5e531319a76129f339
+    {
+        public string GetTitle()
+        {
+            return _field.Title;
+        }
+    }
+}
