@@ -44,23 +44,23 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public bool IsFolderAvailable() { return IsFolder(); }
     }
 
-    /// <summary>A column of the list found by internal name (TaskRunnerCore.12 writes the system dates to it).</summary>
-    internal class DrabedorListFields : Field
-    {
-    }
-
     /// <summary>A managed metadata column of a document whose term did not resolve (TaskRunnerCore.9).</summary>
     internal class SPDocumentSPField : Field
     {
     }
 
     /// <summary>The taxonomy values of an item, set column by column (TaskRunner.Core).</summary>
-    public class TaxonomyMetadata : SPRemoteObject
+    public class TaxonomyMetadata
     {
+        private readonly System.Collections.Generic.Dictionary<string, string> _values = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+
+        public System.Collections.Generic.IDictionary<string, string> Values { get { return _values; } }
+
+        public void SetValue(string internalName, string value) { _values[internalName] = value; }
     }
 
     /// <summary>A document of the destination whose business-data values are set (TaskRunner.Core).</summary>
-    public class SPDMSItem : SPRemoteObject
+    public class SPDMSItem : TaxonomyMetadata
     {
     }
 }

@@ -1,8 +1,7 @@
-// The engine's remaining list objects: SPMField (TaskRunnerCore.11), SPField and SPRemoteObject/SPFolderItem
-// (TaskRunner.Core's business-data and taxonomy values), SPFileItemProperties/SPTargetFolder/SPListDetails
-// (TaskRunner.Sharepoint.Core's system data), SharePointFolder (.14), SharePointList (.6), FolderInfo (.13),
-// ClientSafeSPFolder (.7). Fields and folders of the destination list over the engine's Field and the client
-// library's folder. Missing from the first commit.
+// The engine's remaining list objects: the date settings of a column (TaskRunnerCore.11), SPField (TaskRunner.Core's
+// business-data values), SPListDetails (TaskRunner.Sharepoint.Core's system data), SharePointFolder (.14),
+// SharePointList (.6), FolderInfo (.13), ServerResult (.18). Fields and folders of the destination list over the
+// engine's Field and the client library's folder. Missing from the first commit.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -10,91 +9,13 @@ using Csom = Microsoft.SharePoint.Client;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
-    /// <summary>A destination column mapped from a source column (TaskRunnerCore.11).</summary>
-    internal class SPMField : Field
-    {
-        /// <summary>The source column's display name.</summary>
-        public string SPDisplayName { get; set; }
-
-        public string GetTargetFieldName() { return TargetInternalName ?? InternalName; }
-        public string GetSPType() { return TypeAsString; }
-        public SPMFieldType GetSPFieldType() { return new SPMFieldType(this); }
-
-        /// <summary>Turns a value into the form the column stores; returns an error message, empty when it converts.</summary>
-        public string ConvertToNativeStoreFormat(string value, ref string compiledValue, ref string typeName, bool isFolder)
-        {
-            typeName = TypeAsString;
-            if (string.IsNullOrEmpty(value))
-            {
-                compiledValue = string.Empty;
-                return string.Empty;
-            }
-            switch (TypeAsString)
-            {
-                case "DateTime":
-                    DateTime date;
-                    if (!DateTime.TryParse(value, CultureInfo.GetCultureInfo(CultureLCID > 0 ? CultureLCID : 1033), DateTimeStyles.None, out date))
-                    {
-                        return "'" + value + "' is not a date.";
-                    }
-                    compiledValue = date.ToString("s", CultureInfo.InvariantCulture);
-                    return string.Empty;
-                case "Number":
-                case "Currency":
-                    double number;
-                    if (!double.TryParse(value, NumberStyles.Any, CultureInfo.CurrentCulture, out number))
-                    {
-                        return "'" + value + "' is not a number.";
-                    }
-                    compiledValue = number.ToString(CultureInfo.InvariantCulture);
-                    return string.Empty;
-                case "Boolean":
-                    bool flag = value == "1" || string.Equals(value, "yes", StringComparison.OrdinalIgnoreCase) || string.Equals(value, "true", StringComparison.OrdinalIgnoreCase);
-                    compiledValue = flag ? "1" : "0";
-                    return string.Empty;
-                default:
-                    compiledValue = CompileMetadataValue(value);
-                    return string.Empty;
-            }
-        }
-    }
-
     /// <summary>The date settings of a date column (calendar and culture its values are written in).</summary>
     internal class SPMFieldType
     {
-        private readonly SPMField _field;
-        internal SPMFieldType(SPMField field) { _field = field; }
+        private readonly Pelvera.SharePoint.Remoting.Field _field;
+        internal SPMFieldType(Pelvera.SharePoint.Remoting.Field field) { _field = field; }
         public int GetCalendarType() { return 1; }
         public int GetDatesCulture() { return _field.CultureLCID > 0 ? _field.CultureLCID : CultureInfo.CurrentCulture.LCID; }
-    }
-
-    /// <summary>An object of the destination (item or folder) whose business-data and taxonomy columns are set.</summary>
-    public class SPRemoteObject
-    {
-        private readonly Dictionary<string, string> _values = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
-
-        public IDictionary<string, string> Values { get { return _values; } }
-
-        public void SetValue(string internalName, string value) { _values[internalName] = value; }
-    }
-
-    /// <summary>A folder of the destination; ChannelFolderUrl is its URL.</summary>
-    public class SPFolderItem : SPRemoteObject
-    {
-        public string ChannelFolderUrl { get; set; }
-    }
-
-    /// <summary>The system values (dates, users, approval) of an imported file.</summary>
-    public class SPFileItemProperties : SPRemoteObject
-    {
-        public string Url { get; set; }
-    }
-
-    /// <summary>The destination folder whose system values are written after the import.</summary>
-    public class SPTargetFolder
-    {
-        public string SharePointFolder { get; set; }
-        public bool IsImportRequired { get; set; }
     }
 
     /// <summary>The settings of the destination list that decide which system values are written.</summary>
@@ -107,12 +28,12 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
     public class SharePointFolder
     {
         private readonly Csom.Folder _folder;
-        private readonly Pelvera.Dockit.AllList.Updating.ListManagement.ListFolder _item;
+        private readonly Pelvera.Dockit.AllList.Updating.ListManagement.ListItem _item;
 
         public SharePointFolder(Csom.Folder folder)
         {
             _folder = folder;
-            _item = new Pelvera.Dockit.AllList.Updating.ListManagement.ListFolder(folder.ListItemAllFields);
+            _item = new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(folder.ListItemAllFields);
         }
 
         public DateTime GetCreatedDate() { return _folder.TimeCreated; }
@@ -132,8 +53,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         /// <summary>The folder's own item, whose columns are set and then updated.</summary>
         public class SharePointFolderItems
         {
-            private readonly Pelvera.Dockit.AllList.Updating.ListManagement.ListFolder _item;
-            internal SharePointFolderItems(Pelvera.Dockit.AllList.Updating.ListManagement.ListFolder item) { _item = item; }
+            private readonly Pelvera.Dockit.AllList.Updating.ListManagement.ListItem _item;
+            internal SharePointFolderItems(Pelvera.Dockit.AllList.Updating.ListManagement.ListItem item) { _item = item; }
             public void SetSpecificFieldValue(string internalName, object value) { _item.SetValue(internalName, value); }
             public bool Update() { return _item.Update(); }
         }
@@ -168,12 +89,6 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             item.Context.ExecuteQuery();
             return true;
         }
-    }
-
-    /// <summary>The destination folder whose items TaskRunnerCore.7 enumerates.</summary>
-    public class ClientSafeSPFolder
-    {
-        public string Url { get; set; }
     }
 
     /// <summary>An answer of the server that a request handler collects (TaskRunnerCore.18).</summary>

@@ -1,12 +1,15 @@
-// The engine's destination folder (TaskRunnerCore.5/.15, TaskRunnerCore_2): a folder of the destination list over the
-// client library's folder and its list item (in this build the CSOM stand-in). Missing from the first commit.
+// The engine's destination folder (TaskRunnerCore.2/.5/.7/.15/.18, TaskRunnerCore_2, TaskRunner.Core,
+// TaskRunner.Sharepoint.Core): one folder of the destination list under the names its partials give it – Folder,
+// ListFolder, SPFolderItem, ClientSafeSPFolder, SPTargetFolder and IDListFolder (the project file aliases those names to
+// this class) – over the client library's folder and its list item (in this build the CSOM stand-in). Missing from the
+// first commit.
 using System;
 using System.Collections.Generic;
 using Csom = Microsoft.SharePoint.Client;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
-    public partial class Folder : IDisposable
+    public partial class Folder : Pelvera.Dockit.AllList.Updating.ListManagement.ListItem, Pelvera.DMS.AllList.IDListFolder
     {
         private Csom.Folder _folder;
         private readonly Csom.ClientContext _context;
@@ -19,13 +22,30 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             _context = context;
             _webUrl = (webUrl ?? string.Empty).TrimEnd('/');
             _serverRelativeUrl = (serverRelativeUrl ?? string.Empty).TrimEnd('/');
-            Properties = new FolderProperties(this);
         }
 
-        /// <summary>The local path of the source folder this destination folder is filled from.</summary>
-        public string SourcePath { get; set; }
         public string RelativeUrl { get { return _serverRelativeUrl; } }
-        public FolderProperties Properties { get; private set; }
+        /// <summary>The folder's absolute URL (the names ClientSafeSPFolder and SPFolderItem read it by).</summary>
+        public string Url { get { return BaseUrl(); } }
+        public string ChannelFolderUrl { get { return BaseUrl(); } }
+        /// <summary>The folder's server-relative URL, as the system-data updater takes it (SPTargetFolder).</summary>
+        public string SharePointFolder { get { return _serverRelativeUrl; } }
+        /// <summary>True when the folder's system values are to be written after the import.</summary>
+        public bool IsImportRequired { get; set; }
+
+        /// <summary>The list and the web that hold the folder (IDListFolder).</summary>
+        public Pelvera.DMS.AllList.DListInfo DList
+        {
+            get
+            {
+                Csom.List list = Load().ListItemAllFields.ParentList;
+                _context.Load(list);
+                _context.ExecuteQuery();
+                return new Pelvera.DMS.AllList.DListInfo { Guid = list.Id, ItemCount = list.ItemCount };
+            }
+        }
+
+        public Pelvera.DMS.AllList.DListWebInfo DListWeb { get { return new Pelvera.DMS.AllList.DListWebInfo { Url = _webUrl }; } }
 
         private Csom.Folder Load()
         {
@@ -34,11 +54,12 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 _folder = _context.Web.GetFolderByServerRelativeUrl(_serverRelativeUrl);
                 _context.Load(_folder);
                 _context.ExecuteQuery();
+                Attach(_folder.ListItemAllFields);
             }
             return _folder;
         }
 
-        private Csom.ListItem Item { get { return Load().ListItemAllFields; } }
+        protected override Csom.ListItem ClientItem { get { return Load().ListItemAllFields; } }
 
         public bool IsFolder()
         {
@@ -52,12 +73,12 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
         public bool Exists { get { return IsFolder(); } }
         public bool IsValid() { return IsFolder(); }
-        public void ResetStatus() { _exists = null; _folder = null; }
+        public override void ResetStatus() { _exists = null; _folder = null; }
 
         public string Name { get { return Load().Name; } }
         public DateTime CreatedTime { get { return Load().TimeCreated; } }
         public DateTime ModifiedTime { get { return Load().TimeLastModified; } }
-        public Dictionary<string, object> FieldValues { get { return Item.FieldValues; } }
+        public Dictionary<string, object> FieldValues { get { return ClientItem.FieldValues; } }
         public string ContentTypeName { get { return Convert.ToString(Value("ContentType")); } }
         public string ApprovalStatus { get { return Convert.ToString(Value("_ModerationStatus")); } }
         public object CreatedBy { get { return Value("Author"); } }
@@ -78,7 +99,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public bool HasUniqueId() { return Load().UniqueId != Guid.Empty; }
 
         /// <summary>The folder's absolute URL.</summary>
-        public string BaseUrl()
+        public override string BaseUrl()
         {
             Uri web = new Uri(_webUrl + "/");
             return web.GetLeftPart(UriPartial.Authority) + _serverRelativeUrl;
@@ -116,34 +137,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             return null;
         }
 
-        public void SetFieldValue(string internalName, object value) { Item[internalName] = value; }
-        public void SetSoapFieldValue(string internalName, string value) { Item[internalName] = value; }
-        public void ResetUserField(string internalName) { Item[internalName] = null; }
-
-        /// <summary>Writes a date column's value as a local (not UTC) time.</summary>
-        public void SetDateTimeKind(string internalName, DateTimeKind kind)
-        {
-            object value = Item[internalName];
-            if (value is DateTime)
-            {
-                Item[internalName] = DateTime.SpecifyKind((DateTime)value, kind);
-            }
-        }
-
-        public bool Update(ref string error)
-        {
-            try
-            {
-                Item.Update();
-                _context.ExecuteQuery();
-                return true;
-            }
-            catch (Exception ex)
-            {
-                error = ex.Message;
-                return false;
-            }
-        }
+        public void SetSoapFieldValue(string internalName, string value) { SetValue(internalName, value); }
+        public void ResetUserField(string internalName) { SetValue(internalName, null); }
 
         public bool DeleteFolder()
         {
@@ -154,18 +149,6 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
 
         public void Dispose() { _folder = null; }
-
-        /// <summary>The folder's column values that the engine stages before Update.</summary>
-        public class FolderProperties
-        {
-            private readonly Folder _owner;
-            internal FolderProperties(Folder owner) { _owner = owner; }
-
-            internal void AddPropertyValue(Field field, object value)
-            {
-                _owner.SetFieldValue(field.InternalName, value);
-            }
-        }
 
         /// <summary>The web that holds the folder.</summary>
         public class FolderWeb

@@ -1,7 +1,7 @@
-// The engine's list items and their column values (TaskRunnerCore.2/.5/.10/.11/.12/.14, TaskRunner.Core,
-// TaskRunner.Sharepoint.Core name them ListItem, ListFolder, Item, AllListManager.ListItem, DrabedorList,
-// SharePointFolder, SPFolderItem, SPRemoteObject, SPFileItemProperties, SPTargetFolder): an item of the destination
-// list over the client library's list item (in this build the CSOM stand-in). Missing from the first commit.
+// The engine's list item (TaskRunnerCore.2/.5/.10/.11/.12, TaskRunner.Sharepoint.Core): one item of the destination
+// list under the names its partials give it – ListManagement.ListItem, Item, DrabedorList, AllListManager.ListItem and
+// SPFileItemProperties (the project file aliases those names to this class) – over the client library's list item (in
+// this build the CSOM stand-in). Missing from the first commit.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -10,26 +10,29 @@ using Csom = Microsoft.SharePoint.Client;
 
 namespace Pelvera.Dockit.AllList.Updating.ListManagement
 {
-    /// <summary>A list item of the destination list: its column values, written back by Update.</summary>
+    /// <summary>A list item of the destination list: its column values, staged and written back by Update.</summary>
     public class ListItem
     {
         private Csom.ListItem _item;
-        private readonly Hashtable _properties = new Hashtable(StringComparer.OrdinalIgnoreCase);
+        private readonly ItemProperties _properties;
+        private bool _versionSuppressed;
 
         public ListItem()
         {
+            _properties = new ItemProperties(this);
         }
 
-        public ListItem(Csom.ListItem item)
+        public ListItem(Csom.ListItem item) : this()
         {
             Attach(item);
         }
 
-        /// <summary>Joins the item to the client library's item that holds it on the server.</summary>
+        /// <summary>Joins the item to the client library's item that holds it on the server and reads its values.</summary>
         public void Attach(Csom.ListItem item)
         {
             _item = item;
             _properties.Clear();
+            _properties.Changed.Clear();
             if (item != null)
             {
                 foreach (KeyValuePair<string, object> pair in item.FieldValues)
@@ -39,76 +42,114 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             }
         }
 
-        protected Csom.ListItem ClientItem { get { return _item; } }
+        protected virtual Csom.ListItem ClientItem { get { return _item; } }
 
-        public int ID { get { return _item != null ? _item.Id : Convert.ToInt32(_properties["ID"] ?? 0); } }
+        public int ID { get { return ClientItem != null ? ClientItem.Id : Convert.ToInt32(_properties["ID"] ?? 0); } }
         /// <summary>The column values by internal name.</summary>
-        public Hashtable Properties { get { return _properties; } }
-        public object ParentList { get { return _item != null ? _item.ParentList : null; } }
-        public object GetParentList() { return ParentList; }
+        public ItemProperties Properties { get { return _properties; } }
+        public Csom.List ParentList { get { return ClientItem != null ? ClientItem.ParentList : null; } }
+        public Csom.List GetParentList() { return ParentList; }
+
+        /// <summary>The source file the item is filled from (its dates become the item's system dates).</summary>
+        public string SourcePath { get; set; }
 
         public object GetValue(string internalName) { return _properties[internalName]; }
 
         public bool SetValue(string internalName, object value)
         {
             _properties[internalName] = value;
+            _properties.Changed.Add(internalName);
             return true;
         }
 
-        public void SetFieldValue(string internalName, object value) { SetValue(internalName, value); }
+        public virtual void SetFieldValue(string internalName, object value) { SetValue(internalName, value); }
+        internal void SetFieldValue(Field field, object value) { SetValue(field.GetTargetFieldName(), value); }
 
         /// <summary>Marks a date column's value as local, UTC or unspecified time.</summary>
         public void SetDateTimeKind(string internalName, DateTimeKind kind)
         {
             object value = _properties[internalName];
+            DateTime parsed;
             if (value is DateTime)
             {
-                _properties[internalName] = DateTime.SpecifyKind((DateTime)value, kind);
+                SetValue(internalName, DateTime.SpecifyKind((DateTime)value, kind));
             }
-            else if (value is string)
+            else if (value is string && DateTime.TryParse((string)value, out parsed))
             {
-                DateTime parsed;
-                if (DateTime.TryParse((string)value, out parsed))
-                {
-                    _properties[internalName] = DateTime.SpecifyKind(parsed, kind);
-                }
+                SetValue(internalName, DateTime.SpecifyKind(parsed, kind));
             }
         }
 
         public void SetFieldDateTimeKind(string internalName) { SetDateTimeKind(internalName, DateTimeKind.Utc); }
         public void SetFieldDateTimeKind(string internalName, DateTimeKind kind) { SetDateTimeKind(internalName, kind); }
 
-        public bool IsItem() { return _item == null || _item.FileSystemObjectType != Csom.FileSystemObjectType.Folder; }
-        public bool IsExistingItem() { return _item != null; }
+        public bool IsItem() { return ClientItem == null || ClientItem.FileSystemObjectType != Csom.FileSystemObjectType.Folder; }
+        public bool IsExistingItem() { return ClientItem != null; }
         public string VersionNo() { return Convert.ToString(_properties["_UIVersionString"]); }
+        public object GetBaseObject() { return VersionNo(); }
 
         /// <summary>The item's absolute URL.</summary>
-        public string BaseUrl()
+        public virtual string BaseUrl()
         {
             string fileRef = Convert.ToString(_properties["FileRef"]);
-            if (_item == null || string.IsNullOrEmpty(fileRef))
+            if (ClientItem == null || string.IsNullOrEmpty(fileRef))
             {
                 return fileRef;
             }
-            return new Uri(new Uri(_item.Context.Url), fileRef).AbsoluteUri;
+            return new Uri(new Uri(ClientItem.Context.Url), fileRef).AbsoluteUri;
         }
 
         public string GetReferenceDataForLogging() { return BaseUrl(); }
         public string GetListItemIdentity() { return ID + ";" + BaseUrl(); }
 
+        public DateTime GetSourceCreatedDateTime() { return File.GetCreationTimeUtc(SourcePath); }
+        public DateTime GetSourceLastModifiedDateTime() { return File.GetLastWriteTimeUtc(SourcePath); }
+        public ItemWebService GetWebService() { return new ItemWebService(ClientItem); }
+
+        public bool HasUniqueRoleAssignments() { return ClientItem != null && ClientItem.HasUniqueRoleAssignments; }
+
+        public void ResetRoleInheritance()
+        {
+            ClientItem.ResetRoleInheritance();
+            ClientItem.Context.ExecuteQuery();
+        }
+
+        public bool IsContentApprovalEnabled() { return ClientItem != null && ClientItem.ParentList.EnableModeration; }
+
+        /// <summary>The server's version family (the client library answers for SharePoint 2013 and later).</summary>
+        public Pelvera.SharePoint.Remoting.SPVersionFamily GetServiceVersionFamily() { return Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013; }
+        public Pelvera.SharePoint.Remoting.SPVersionFamily GetDataModelInterfaceVersionFamily() { return GetServiceVersionFamily(); }
+
+        /// <summary>With suppression on, Update overwrites the current version instead of adding one.</summary>
+        public void SetSPMetadataVersionMode(bool suppressVersion) { _versionSuppressed = suppressVersion; }
+        public void ResetSPMetadataVersionMode() { _versionSuppressed = false; }
+
+        /// <summary>Staged changes are written by CommitChanges (the client library sends them in one update).</summary>
+        public bool StartTransaction(bool keepTransaction) { return keepTransaction; }
+        public void CommitChanges() { Update(); }
+
         /// <summary>Writes the staged column values to the server.</summary>
         public bool Update()
         {
-            if (_item == null)
+            Csom.ListItem item = ClientItem;
+            if (item == null)
             {
                 return false;
             }
-            foreach (DictionaryEntry entry in _properties)
+            foreach (string name in _properties.Changed)
             {
-                _item[(string)entry.Key] = entry.Value;
+                item[name] = _properties[name];
             }
-            _item.Update();
-            _item.Context.ExecuteQuery();
+            if (_versionSuppressed)
+            {
+                item.UpdateOverwriteVersion();
+            }
+            else
+            {
+                item.Update();
+            }
+            item.Context.ExecuteQuery();
+            _properties.Changed.Clear();
             return true;
         }
 
@@ -127,79 +168,58 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
 
         public bool DeleteListItem()
         {
-            if (_item == null)
+            Csom.ListItem item = ClientItem;
+            if (item == null)
             {
                 return false;
             }
-            _item.DeleteObject();
-            _item.Context.ExecuteQuery();
+            item.DeleteObject();
+            item.Context.ExecuteQuery();
             _item = null;
             return true;
         }
 
-        public void ResetStatus()
+        public virtual void ResetStatus()
         {
-            Attach(_item);
+            Attach(ClientItem);
         }
-    }
 
-    /// <summary>A folder item of the destination list (TaskRunnerCore.2 reads its column values).</summary>
-    public class ListFolder : ListItem
-    {
-        public ListFolder() { }
-        public ListFolder(Csom.ListItem item) : base(item) { }
-    }
-}
-
-namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
-{
-    using Pelvera.Dockit.AllList.Updating.ListManagement;
-
-    /// <summary>A list item of the destination list whose columns TaskRunnerCore.11 sets.</summary>
-    public class Item : ListItem
-    {
-        private bool _versionSuppressed;
-
-        public Item() { }
-        public Item(Csom.ListItem item) : base(item) { }
-
-        internal void SetFieldValue(SPMField field, object value) { SetValue(field.GetTargetFieldName(), value); }
-
-        /// <summary>With suppression on, Update overwrites the current version instead of adding one.</summary>
-        public void SetSPMetadataVersionMode(bool suppressVersion) { _versionSuppressed = suppressVersion; }
-        public void ResetSPMetadataVersionMode() { _versionSuppressed = false; }
-
-        public new bool Update()
+        /// <summary>Adds the file as an attachment of the item; empty when done, else the error.</summary>
+        public string CheckIn(string fileName, Stream content)
         {
-            if (!_versionSuppressed || ClientItem == null)
+            try
             {
-                return base.Update();
+                Csom.AttachmentCreationInformation info = new Csom.AttachmentCreationInformation();
+                info.FileName = fileName;
+                info.ContentStream = content;
+                ClientItem.AttachmentFiles.Add(info);
+                ClientItem.Context.ExecuteQuery();
+                return string.Empty;
             }
-            foreach (DictionaryEntry entry in Properties)
+            catch (Exception ex)
             {
-                ClientItem[(string)entry.Key] = entry.Value;
+                return ex.Message;
             }
-            ClientItem.UpdateOverwriteVersion();
-            ClientItem.Context.ExecuteQuery();
-            return true;
         }
-    }
 
-    /// <summary>An item whose dates and columns TaskRunnerCore.12 sets from the source file.</summary>
-    public class DrabedorList : ListItem
-    {
-        public DrabedorList() { }
-        public DrabedorList(Csom.ListItem item) : base(item) { }
+        /// <summary>The column values of an item; what is set through SetValue or AddPropertyValue is written by Update.</summary>
+        public class ItemProperties : Hashtable
+        {
+            private readonly ListItem _owner;
 
-        /// <summary>The source file the item is filled from (its dates become the item's system dates).</summary>
-        public string SourcePath { get; set; }
+            internal ItemProperties(ListItem owner) : base(StringComparer.OrdinalIgnoreCase)
+            {
+                _owner = owner;
+                Changed = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            }
 
-        public DateTime GetSourceCreatedDateTime() { return File.GetCreationTimeUtc(SourcePath); }
-        public DateTime GetSourceLastModifiedDateTime() { return File.GetLastWriteTimeUtc(SourcePath); }
+            internal HashSet<string> Changed { get; private set; }
 
-        internal void SetFieldValue(Field field, object value) { SetValue(field.InternalName, value); }
-
-        public ItemWebService GetWebService() { return new ItemWebService(ClientItem); }
+            internal void AddPropertyValue(Field field, object value)
+            {
+                _owner.SetValue(field.InternalName, value);
+            }
+        }
 
         /// <summary>The web that holds the item, as far as the engine asks it.</summary>
         public class ItemWebService
@@ -209,75 +229,6 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
             /// <summary>Created/Modified may be written when the item is on a server (the client library writes them).</summary>
             public bool CanSetSystemDates() { return _item != null; }
-        }
-    }
-
-    /// <summary>The engine's list objects under the names the upload partial (TaskRunnerCore.10) gives them.</summary>
-    internal static class AllListManager
-    {
-        /// <summary>A list item or document that the upload fills and checks in.</summary>
-        public class ListItem : Pelvera.Dockit.AllList.Updating.ListManagement.ListItem
-        {
-            private bool _inTransaction;
-
-            public ListItem() { }
-            public ListItem(Csom.ListItem item) : base(item) { }
-
-            public bool HasUniqueRoleAssignments() { return ClientItem != null && ClientItem.HasUniqueRoleAssignments; }
-
-            public void ResetRoleInheritance()
-            {
-                ClientItem.ResetRoleInheritance();
-                ClientItem.Context.ExecuteQuery();
-            }
-
-            public bool IsContentApprovalEnabled()
-            {
-                return ClientItem != null && ClientItem.ParentList.EnableModeration;
-            }
-
-            public object GetBaseObject() { return GetValue("_UIVersionString"); }
-
-            /// <summary>The server's version family (the client library answers for SharePoint 2013 and later).</summary>
-            public Pelvera.SharePoint.Remoting.SPVersionFamily GetServiceVersionFamily() { return Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2013; }
-            public Pelvera.SharePoint.Remoting.SPVersionFamily GetDataModelInterfaceVersionFamily() { return GetServiceVersionFamily(); }
-
-            /// <summary>Starts collecting changes; CommitChanges writes them in one update.</summary>
-            public bool StartTransaction(bool keepTransaction)
-            {
-                _inTransaction = keepTransaction;
-                return _inTransaction;
-            }
-
-            public void CommitChanges()
-            {
-                _inTransaction = false;
-                Update();
-            }
-
-            /// <summary>Adds the file as an attachment of the item; empty when done, else the error.</summary>
-            public string CheckIn(string fileName, Stream content)
-            {
-                try
-                {
-                    Csom.AttachmentCreationInformation info = new Csom.AttachmentCreationInformation();
-                    info.FileName = fileName;
-                    info.ContentStream = content;
-                    ClientItem.AttachmentFiles.Add(info);
-                    ClientItem.Context.ExecuteQuery();
-                    return string.Empty;
-                }
-                catch (Exception ex)
-                {
-                    return ex.Message;
-                }
-            }
-        }
-
-        /// <summary>A column of the list as the upload checks mandatory values.</summary>
-        public class Field : Pelvera.Dockit.AllList.Updating.ProcessManagement.Field
-        {
-            public string type { get { return TypeAsString; } }
         }
     }
 }

@@ -4,6 +4,7 @@
 using System;
 using System.Collections.Generic;
 using System.Collections.Specialized;
+using System.Globalization;
 using System.Linq;
 
 namespace Pelvera.SharePoint.Remoting
@@ -97,6 +98,55 @@ namespace Pelvera.SharePoint.Remoting
             _cachedValues[label] = value;
         }
 
+        // The column as a mapping of a source column (the engine's SPMField).
+
+        /// <summary>The source column's display name.</summary>
+        public string SPDisplayName { get; set; }
+
+        public string GetTargetFieldName() { return TargetInternalName ?? InternalName; }
+        public string GetSPType() { return TypeAsString; }
+        internal Pelvera.Dockit.AllList.Updating.ProcessManagement.SPMFieldType GetSPFieldType() { return new Pelvera.Dockit.AllList.Updating.ProcessManagement.SPMFieldType(this); }
+
+        /// <summary>Turns a value into the form the column stores; returns an error message, empty when it converts.</summary>
+        public string ConvertToNativeStoreFormat(string value, ref string compiledValue, ref string typeName, bool isFolder)
+        {
+            typeName = TypeAsString;
+            if (string.IsNullOrEmpty(value))
+            {
+                compiledValue = string.Empty;
+                return string.Empty;
+            }
+            switch (TypeAsString)
+            {
+                case "DateTime":
+                    DateTime date;
+                    if (!DateTime.TryParse(value, CultureInfo.GetCultureInfo(CultureLCID > 0 ? CultureLCID : 1033), DateTimeStyles.None, out date))
+                    {
+                        return "'" + value + "' is not a date.";
+                    }
+                    compiledValue = date.ToString("s", CultureInfo.InvariantCulture);
+                    return string.Empty;
+                case "Number":
+                case "Currency":
+                    double number;
+                    if (!double.TryParse(value, NumberStyles.Any, CultureInfo.CurrentCulture, out number))
+                    {
+                        return "'" + value + "' is not a number.";
+                    }
+                    compiledValue = number.ToString(CultureInfo.InvariantCulture);
+                    return string.Empty;
+                case "Boolean":
+                    bool flag = value == "1" || string.Equals(value, "yes", StringComparison.OrdinalIgnoreCase) || string.Equals(value, "true", StringComparison.OrdinalIgnoreCase);
+                    compiledValue = flag ? "1" : "0";
+                    return string.Empty;
+                default:
+                    compiledValue = CompileMetadataValue(value);
+                    return string.Empty;
+            }
+        }
+
+        public string type { get { return TypeAsString; } }
+
         public string GetInternalName()
         {
             return InternalName;
@@ -180,6 +230,8 @@ namespace Pelvera.SharePoint.Remoting
         }
 
         public WebTargetDetails TargetDetails { get; private set; }
+        /// <summary>How many terms a taxonomy lookup fetches at most.</summary>
+        public int TaxonomyTermRowLimit { get; set; }
 
         internal class WebTargetDetails
         {
@@ -249,6 +301,21 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
     /// <summary>The list field under the plain name the engine's partials use (TaskRunnerCore.8/.15, TaskRunnerCore_2).</summary>
     internal class Field : Pelvera.Dockit.AllList.Updating.ListManagement.Field
     {
+        /// <summary>The remote object model's field read into the engine's field (its name, title, type and rules).</summary>
+        public static implicit operator Field(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)
+        {
+            if (field == null)
+            {
+                return null;
+            }
+            Field result = new Field();
+            result.InternalName = field.GetInternalName();
+            result.DisplayName = field.GetDisplayName();
+            result.TypeAsString = field.GetFieldType();
+            result.Required = field.IsRequired();
+            result.DefaultValue = field.GetDefaultValue();
+            return result;
+        }
     }
 }
 
