@@ -1,7 +1,8 @@
 // The engine's list item (TaskRunnerCore.2/.5/.10/.11/.12, TaskRunner.Sharepoint.Core): one item of the destination
 // list under the names its partials give it – ListManagement.ListItem, Item, DrabedorList, AllListManager.ListItem and
 // SPFileItemProperties (the project file aliases those names to this class) – over the client library's list item (in
-// this build the CSOM stand-in). Missing from the first commit.
+// this build the CSOM stand-in), or over the remote object model's folder that TaskRunnerCore.16 hands on. Missing from
+// the first commit.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -14,6 +15,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
     public class ListItem
     {
         private Csom.ListItem _item;
+        private Pelvera.DocKIT.AllList.Updating.RemoteFolder _remoteFolder;
         private readonly ItemProperties _properties;
         private bool _versionSuppressed;
 
@@ -25,6 +27,23 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
         public ListItem(Csom.ListItem item) : this()
         {
             Attach(item);
+        }
+
+        /// <summary>The remote object model's folder as the engine's item (TaskRunnerCore.16 hands it to .11's setters): the
+        /// values set on the item are the folder's metadata, and Update writes them.</summary>
+        public static implicit operator ListItem(Pelvera.DocKIT.AllList.Updating.RemoteFolder folder)
+        {
+            if (folder == null)
+            {
+                return null;
+            }
+            ListItem item = new ListItem();
+            item._remoteFolder = folder;
+            foreach (KeyValuePair<string, string> pair in folder.Metadata)
+            {
+                item._properties[pair.Key] = pair.Value;
+            }
+            return item;
         }
 
         /// <summary>Joins the item to the client library's item that holds it on the server and reads its values.</summary>
@@ -59,6 +78,10 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
         {
             _properties[internalName] = value;
             _properties.Changed.Add(internalName);
+            if (_remoteFolder != null)
+            {
+                _remoteFolder.SetFieldValue(internalName, value == null ? null : Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture));
+            }
             return true;
         }
 
@@ -84,7 +107,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
         public void SetFieldDateTimeKind(string internalName, DateTimeKind kind) { SetDateTimeKind(internalName, kind); }
 
         public bool IsItem() { return ClientItem == null || ClientItem.FileSystemObjectType != Csom.FileSystemObjectType.Folder; }
-        public bool IsExistingItem() { return ClientItem != null; }
+        public bool IsExistingItem() { return ClientItem != null || (_remoteFolder != null && _remoteFolder.ExistsInDestination()); }
         public string VersionNo() { return Convert.ToString(_properties["_UIVersionString"]); }
         public object GetBaseObject() { return VersionNo(); }
 
@@ -134,7 +157,8 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             Csom.ListItem item = ClientItem;
             if (item == null)
             {
-                return false;
+                string message = null;
+                return _remoteFolder != null && _remoteFolder.SetMetadata(ref message);
             }
             foreach (string name in _properties.Changed)
             {
