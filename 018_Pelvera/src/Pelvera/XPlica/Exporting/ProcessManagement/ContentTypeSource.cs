@@ -4,6 +4,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     {
         Specific,
         SharePoint,
-        LookupFile
+        LookupFile,
+        // 023's engine (TaskRunnerCore.13/.15): a content type that a function names.
+        Function
     }
 }

@@ -792,20 +792,6 @@ namespace Pelvera.DocKIT.AllList.Updating
         #endregion Helper types
     }
 
-    /// <summary>What happens to a folder's contents when the folder is deleted.</summary>
-    public enum FolderDeleteOption
-    {
-        None,
-        DeleteFolderItems,
-        DeleteItemButKeepFoldersIntact,
-        DeleteTopLevelItemsOnly,
-        // 022's folder options page (App/MetadataPages/FolderOptionsPage): what a delete does with a traversed folder.
-        DeleteFolder,
-        FailImport,
-        SkipFolders,
-        NoAction = None
-    }
-
     /// <summary>The credential that a scheduled run uses for a saved user context.</summary>
     internal static class WebCredentialProvider
     {

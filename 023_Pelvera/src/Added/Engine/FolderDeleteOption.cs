@@ -1,0 +1,21 @@
+// What a delete does with a folder's contents: read by the engine (TaskRunnerCore.3/.4/.5), UpdateRunner and 022's folder
+// options page (For022.FolderOptionsPage).
+namespace Pelvera.DocKIT.AllList.Updating
+{
+    /// <summary>What happens to a folder's contents when the folder is deleted.</summary>
+    public enum FolderDeleteOption
+    {
+        None,
+        DeleteFolderItems,
+        DeleteItemButKeepFoldersIntact,
+        DeleteTopLevelItemsOnly,
+        // 022's folder options page (App/MetadataPages/FolderOptionsPage): what a delete does with a traversed folder.
+        DeleteFolder,
+        FailImport,
+        SkipFolders,
+        NoAction = None,
+        // The engine's delete options (TaskRunnerCore.4): the folder's items go at once, or everything goes.
+        DeleteFolderItemsInstantly,
+        DeleteAll
+    }
+}

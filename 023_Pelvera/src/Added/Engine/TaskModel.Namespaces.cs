@@ -1,0 +1,12 @@
+// Names the engine's files import and that hold nothing their bodies use: the aliases Lookup (TaskRunnerCore.9),
+// ClientErrorLog (.16) and FileUtility (.4) are never read, `using Dmxml;` (.3) and 018's XPlica…12 service namespaces (.3,
+// TaskRunner.Sharepoint.Core) give no name the bodies call, nor does the alias XPathExpression (.9).
+namespace Pelvera.DMS.AllList.Lookup { }
+namespace Pelvera.DMS.ClientErrorLog { }
+namespace Pelvera.Common.FileUtility { }
+namespace Dmxml { }
+namespace Pelvera.XPlica.Exporting.XPlicaWeb12 { }
+namespace Pelvera.XPlica.Exporting.XPlicaUser12 { }
+namespace Pelvera.XPlica.Exporting.XPlicaAlert12 { }
+namespace Pelvera.XPlica.Exporting.XPlica { }
+namespace Pelvera.Dockit.AllList.Updating.Model.XPathExpression { }

@@ -1,0 +1,31 @@
+// The engine's own small rule types: how a metadata or delete rule check came out (TaskRunnerCore.2/.10, TaskRunnerCore_2
+// names it TaskRunnerCore.MetadataRuleValidationResult) and a "changed" rule's watched date column (TaskRunnerCore.cs/.2).
+namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
+{
+    partial class TaskRunnerCore
+    {
+        /// <summary>The result of checking an item against the task's metadata or delete rule.</summary>
+        internal enum MetadataRuleValidationResult
+        {
+            ErrorOccurred,
+            Satisfied,
+            NotSatisfied,
+            // TaskRunnerCore.10 reads the result that ValidateMetadataRule gives as NotSatisfied under this name.
+            Unsatisfied = NotSatisfied
+        }
+    }
+
+    /// <summary>A date column that a "changed" rule watches: CreatedDate (IsCreated) or ModifiedDate.</summary>
+    public class ChangedColumn
+    {
+        public ChangedColumn(string columnName, bool isCreated)
+        {
+            ColumnName = columnName;
+            IsCreated = isCreated;
+        }
+
+        public string ColumnName { get; private set; }
+
+        public bool IsCreated { get; private set; }
+    }
+}
