@@ -5,6 +5,7 @@ using Pelvera.Dockit.AllList.Exporting.ExportManagement;
 using Pelvera.Dockit.AllList.Updating.Instrumentation;
 using Pelvera.Dockit.AllList.Updating.Instrumentation.DataAccess;
 using Pelvera.Dockit.AllList.Updating.Model;
+using Pelvera.Dockit.AllList.Updating.ListManagement;
 using Pelvera.DMS;
 using Pelvera.Utility;
 using Pelvera.Windows.Application.Logging;
