@@ -41,7 +41,8 @@ namespace Pelvera.SharePoint.Remoting
         public bool CacheReferenceLocally { get; set; }
 
         // Managed metadata columns.
-        public bool TaxonomyField { get { return TypeAsString.StartsWith("TaxonomyFieldType", StringComparison.OrdinalIgnoreCase); } }
+        /// <summary>The id of the taxonomy column this column belongs to (its hidden note column; ListDetailsCache.PrepareTaxonomyHiddenNoteFields).</summary>
+        public Guid TaxonomyField { get; set; }
         public string MMSWSS_TermStoreId { get; set; }
         public string RootTermGuid { get; set; }
         public string RootTermLabel { get; set; }
@@ -190,7 +191,7 @@ namespace Pelvera.SharePoint.Remoting
     }
 
     /// <summary>The destination list as the engine's list cache reads it.</summary>
-    internal class List
+    internal partial class List
     {
         public List()
         {
