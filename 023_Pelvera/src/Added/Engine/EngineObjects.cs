@@ -13,7 +13,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         /// <summary>The folder the entry was found in.</summary>
         public string CurrentFolder { get; set; }
         /// <summary>For a folder, the number of items it holds.</summary>
-        public int ContentCount { get; set; }
+        public string ContentCount { get; set; }
     }
 
     /// <summary>A site user found by login name: its id and display name.</summary>

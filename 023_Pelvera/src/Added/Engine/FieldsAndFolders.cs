@@ -174,7 +174,7 @@ namespace Pelvera.DMS.AllList
         public int ItemCount { get; set; }
     }
 
-    public class DListWebInfo
+    public partial class DListWebInfo
     {
         public string Url { get; set; }
     }

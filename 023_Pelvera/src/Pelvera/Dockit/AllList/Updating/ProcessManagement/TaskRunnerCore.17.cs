@@ -46,8 +46,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         ClientContext context = folder.RemotingObject.RequestManager.GetClientContext(folder.RemotingObject.GetSiteUrl());
                         string folderUrl = folder.GetServerRelativeUrl();
 
-                        ListItem folderItem = context.Web.GetFileByServerRelativeUrl(folderUrl).ListItemAllFields;
-                        List parentList = folderItem.ParentList;
+                        Microsoft.SharePoint.Client.ListItem folderItem = context.Web.GetFileByServerRelativeUrl(folderUrl).ListItemAllFields;
+                        Microsoft.SharePoint.Client.List parentList = folderItem.ParentList;
 
                         context.Load(context.Web.CurrentUser, user => user.Id);
                         context.Load(parentList);
