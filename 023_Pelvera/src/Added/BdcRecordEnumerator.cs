@@ -5,7 +5,6 @@
 // found by the identifier typed for any filter.
 using System;
 using System.Collections.Generic;
-using XPlicaListManagement12 = Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using Pelvera.Dockit.AllList.Updating.SOM;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.RequestManagement;
