@@ -71,7 +71,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     _listItemProcessCountRow.FilesIgnored = _filesIgnored;
                     _listItemProcessCountRow.TotalFileVersions = _totalFileVersions;
                     _listItemProcessCountRow.FileVersionsExported = _fileVersionsCreated;
-                    _listItemProcessCountRow.TotalErrors = _fileErrors + _folderErrors;
+                    _listItemProcessCountRow.TotalErrors = _totalErrors;
                     _listItemProcessCountRow.TotalSize = _totalSize;
                     _listItemProcessCountRow.ExportedSize = _exportedSize;
                 }
