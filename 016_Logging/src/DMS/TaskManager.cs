@@ -11,7 +11,7 @@ namespace Pelvera.DMS
 	/// folder (Pelvera\DocKIT), or the folder named by the PELVERA_DATA_ROOT environment variable. Not a static class:
 	/// 027's task settings page creates one (TaskSettingsPage.2.vb).
 	/// </summary>
-	public class TaskManager
+	public partial class TaskManager
 	{
 		public const string DEFAULT_TEMPLATE = "Default";
 

@@ -272,7 +272,14 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         Scheduled,
         // No status to set: the runner (.40) leaves the item's status as the library gives it. The service is never sent it.
         [XmlIgnore]
-        NoStatus
+        NoStatus,
+        // The names 023's list updater engine (TaskRunnerCore) gives these statuses; never sent under these names.
+        [XmlIgnore] Rejected = Denied,
+        [XmlIgnore] None = NoStatus,
+        [XmlIgnore] Undefined = NoStatus,
+        [XmlIgnore] NotAvailable = NoStatus,
+        [XmlIgnore] Fixed = Approved,
+        [XmlIgnore] Submitted = Pending
     }
 
     [Serializable]
@@ -292,6 +299,12 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         PersistSystemUsers = 8,
         [XmlEnum(Name = "UpdateApprovalStatus")]
         UpdateApprovalStatus = 16,
+        // The names 023's list updater engine (TaskRunnerCore) sets these flags by; never sent under these names.
+        [XmlIgnore] None = UpdateNone,
+        [XmlIgnore] DoNotIncludeSyetemField = UpdateNone,
+        [XmlIgnore] Date = UpdateSystemDates,
+        [XmlIgnore] AuthorAndEditor = UpdateSystemUsers,
+        [XmlIgnore] ApprovalStatus = UpdateApprovalStatus
     }
 
 
@@ -324,6 +337,9 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         UpdateLastModified = 2,
         [XmlEnum(Name = "DiscussionLastUpdated")]
         DiscussionLastUpdated = 4,
+        // The names 023's list updater engine (TaskRunnerCore) sets these flags by.
+        [XmlIgnore] Created = UpdateCreated,
+        [XmlIgnore] Modified = UpdateLastModified
     }
 
     [Serializable]
@@ -336,6 +352,10 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         [XmlEnum(Name = "UpdateCreatedBy")]
         UpdateCreatedBy = 1,
         [XmlEnum(Name = "UpdateLastModifiedBy")]
-        UpdateLastModifiedBy = 2
+        UpdateLastModifiedBy = 2,
+        // The names 023's list updater engine (TaskRunnerCore) sets these flags by.
+        [XmlIgnore] Created = UpdateCreatedBy,
+        [XmlIgnore] Modified = UpdateLastModifiedBy,
+        [XmlIgnore] CreatedAndModified = UpdateCreatedBy | UpdateLastModifiedBy
     }
 }

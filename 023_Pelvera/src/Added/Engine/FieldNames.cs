@@ -22,17 +22,19 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal const string Version = nameof(Version);
     }
 
-    public enum XPlicaListFieldTypes
+    // Field.GetSPType() gives the field's TypeAsString, so these are SharePoint's type names (the date variants share
+    // SharePoint's one date type name; the other two are names of their own, which only the first matches).
+    public static class XPlicaListFieldTypes
     {
-        AudienceTargetingField,
-        BusinessDataField,
-        DateFieldOnly,
-        DateTimeField,
-        DateTimeFieldFriendlyDisplay,
-        TaxonomyFieldType,
-        TaxonomyFieldTypeMulti,
-        UserField,
-        UserMultiField
+        public const string AudienceTargetingField = "TargetTo";
+        public const string BusinessDataField = "BusinessData";
+        public const string DateFieldOnly = "DateOnly";
+        public const string DateTimeField = "DateTime";
+        public const string DateTimeFieldFriendlyDisplay = "DateTimeFriendly";
+        public const string TaxonomyFieldType = "TaxonomyFieldType";
+        public const string TaxonomyFieldTypeMulti = "TaxonomyFieldTypeMulti";
+        public const string UserField = "User";
+        public const string UserMultiField = "UserMulti";
     }
 
     internal static class XPlicaListFieldValue

@@ -12,7 +12,7 @@ using Csom = Microsoft.SharePoint.Client;
 namespace Pelvera.Dockit.AllList.Updating.ListManagement
 {
     /// <summary>A list item of the destination list: its column values, staged and written back by Update.</summary>
-    public class ListItem
+    public partial class ListItem
     {
         private Csom.ListItem _item;
         private Pelvera.DocKIT.AllList.Updating.RemoteFolder _remoteFolder;

@@ -22,7 +22,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
       private List<DataColumn> _folderMetadataColumns;
       private Dictionary<string, ContentTypeSource> _usedContentTypes;
       private List<DataColumn> _externalSourceAssociatedColumns;
-      private MetadataSettings _metadata;
+      private Pelvera.DocKIT.AllList.Updating.Model.MetadataSettings _metadata;
       private string _verifySystemDateUpdate = "";
        private string _verifySystemUserUpdate = "";
 

@@ -97,10 +97,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     // SetSystemDates runs, so the mapped options are the ones in place when it
                     // runs.
                     _taskSettings.Metadata.ImportFileCreatedDate = _mappingSettings.MetadataSettings.ImportFileCreatedDate;
-                    _taskSettings.Metadata.FileCreatedDateOptions = _mappingSettings.MetadataSettings.FileCreatedDateOptions;
+                    _taskSettings.Metadata.FileCreatedDateOptions = _mappingSettings.MetadataSettings.FileCreatedDateOptions.ToTaskOption();
                     _taskSettings.Metadata.FileCreatedDate = _mappingSettings.MetadataSettings.FileCreatedDate;
                     _taskSettings.Metadata.ImportFileModifiedDate = _mappingSettings.MetadataSettings.ImportFileModifiedDate;
-                    _taskSettings.Metadata.FileModifiedDateOptions = _mappingSettings.MetadataSettings.FileModifiedDateOptions;
+                    _taskSettings.Metadata.FileModifiedDateOptions = _mappingSettings.MetadataSettings.FileModifiedDateOptions.ToTaskOption();
                     _taskSettings.Metadata.FileModifiedDate = _mappingSettings.MetadataSettings.FileModifiedDate;
                     SetSystemDates(item);
                 }
@@ -112,10 +112,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     // The same copy is made for the created-by and modified-by options before
                     // SetSystemUsers.
                     _taskSettings.Metadata.ImportFileCreatedBy = _mappingSettings.MetadataSettings.ImportFileCreatedBy;
-                    _taskSettings.Metadata.FileCreatedByOptions = _mappingSettings.MetadataSettings.FileCreatedByOptions;
+                    _taskSettings.Metadata.FileCreatedByOptions = _mappingSettings.MetadataSettings.FileCreatedByOptions.ToTaskOption();
                     _taskSettings.Metadata.FileCreatedBy = _mappingSettings.MetadataSettings.FileCreatedBy;
                     _taskSettings.Metadata.ImportFileModifiedBy = _mappingSettings.MetadataSettings.ImportFileModifiedBy;
-                    _taskSettings.Metadata.FileModifiedByOptions = _mappingSettings.MetadataSettings.FileModifiedByOptions;
+                    _taskSettings.Metadata.FileModifiedByOptions = _mappingSettings.MetadataSettings.FileModifiedByOptions.ToTaskOption();
                     _taskSettings.Metadata.FileModifiedBy = _mappingSettings.MetadataSettings.FileModifiedBy;
                     SetSystemUsers(item);
                 }
@@ -132,9 +132,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 {
                     // The mapping's approval options are copied into _taskSettings before the
                     // service check, so the switch below reads the mapped values.
-                    _taskSettings.Metadata.FileContentApprovalStatus = _mappingSettings.MetadataSettings.FileContentApprovalStatus;
+                    _taskSettings.Metadata.FileContentApprovalStatus = _mappingSettings.MetadataSettings.FileContentApprovalStatus.ToTaskOption();
                     _taskSettings.Metadata.FileContentApprovalStatusColumnName = _mappingSettings.MetadataSettings.FileContentApprovalStatusColumnName;
-                    _taskSettings.Metadata.FileApproverCommentsOption = _mappingSettings.MetadataSettings.FileApproverCommentsOption;
+                    _taskSettings.Metadata.FileApproverCommentsOption = _mappingSettings.MetadataSettings.FileApproverCommentsOption.ToTaskOption();
                     _taskSettings.Metadata.FileContentApprovalStatusComment = _mappingSettings.MetadataSettings.FileContentApprovalStatusComment;
                     _contentApprovalStatusErrorDescription = CheckServiceStatusForContentApproval(true, _destinationList);
                 }
@@ -175,7 +175,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             break;
                         default:
                             _contentApprovalStatusErrorDescription = String.Empty;
-                            _contentApprovalStatus = _taskSettings.Metadata.FileContentApprovalStatus;
+                            _contentApprovalStatus = _taskSettings.Metadata.FileContentApprovalStatus.ToServiceStatus();
                             _contentApprovalStatusComment = "";
                             break;
                     }

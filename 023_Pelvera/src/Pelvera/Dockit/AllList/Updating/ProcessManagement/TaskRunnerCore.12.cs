@@ -145,7 +145,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 if (_permissionMappingSettings != null && _permissionMappingSettings.PermissionsMapping.UsersList.Count > 0)
                                 {
                                     string[] val = result.Split(';');
-                                    List<Pelvera.DMS.Controls.MappingUsers> usrMapping = _permissionMappingSettings.PermissionsMapping.UsersList;
+                                    List<MappingUsers> usrMapping = _permissionMappingSettings.PermissionsMapping.UsersList;
 
                                     string strDestUser = string.Empty;
                                     string destUserName = string.Empty;
@@ -153,7 +153,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     string status = StringConstantsLabelsWrapper.Instance.errorText;
                                     foreach (string source in val)
                                     {
-                                        foreach (Pelvera.DMS.Controls.MappingUsers map in usrMapping)
+                                        foreach (MappingUsers map in usrMapping)
                                         {
                                             // The destination starts as the raw source name on
                                             // every pass, so a name with no match in the user
@@ -179,12 +179,12 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                             _permissionMappingSettings = Pelvera.DMS.Controls.PermissionsMappingSettings.CreateInstance(_taskSettings.Lookup.DomainTemplateName, false, true);
                                             if (_permissionMappingSettings != null && !string.IsNullOrEmpty(result))
                                             {
-                                                List<Pelvera.DMS.Controls.MappingDomains> domMapping = _permissionMappingSettings.PermissionsMapping.DomainsList;
+                                                List<MappingDomains> domMapping = _permissionMappingSettings.PermissionsMapping.DomainsList;
                                                 Pelvera.DMS.NTFSAttributeReader ntfsAttribute = new Pelvera.DMS.NTFSAttributeReader();
                                                 string accDomain = ntfsAttribute.GetUserDomain(source);
                                                 string accName = ntfsAttribute.GetUserName(source);
                                                 strDestUser = source;
-                                                foreach (Pelvera.DMS.Controls.MappingDomains domMap in domMapping)
+                                                foreach (MappingDomains domMap in domMapping)
                                                 {
                                                     // One domain mapping can list several source domains
                                                     // separated by commas. Each one is compared without
@@ -285,10 +285,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     _fileTimeCreatedUtc = datImpFileTimeUtc;
                     switch (_taskSettings.Metadata.FileCreatedDateOptions)
                     {
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.CurrentSystemDateTime:
+                        case MetadataSystemDateUpdateOptions.CurrentSystemDateTime:
                             _fileTimeCreated = DateTime.Now;
                             break;
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.SpecifiedDateValue:
+                        case MetadataSystemDateUpdateOptions.SpecifiedDateValue:
                             _fileTimeCreated = DateTime.MinValue;
                             try
                             {
@@ -302,7 +302,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 _fileTimeCreated = DateTime.Now;
                             }
                             break;
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.ColumnOptions:
+                        case MetadataSystemDateUpdateOptions.ColumnOptions:
                             _fileTimeCreated = DateTime.Now;
                             // Without a metadata row, the current time set above is used and no
                             // error is raised.
@@ -347,8 +347,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
                         // Both source options read the source created time for this field. The UTC
                         // value is then used at write time.
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.SourceCreatedDateTime:
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.SourceLastModifiedDateTime:
+                        case MetadataSystemDateUpdateOptions.SourceCreatedDateTime:
+                        case MetadataSystemDateUpdateOptions.SourceLastModifiedDateTime:
                             string strCreVal = "";
                             try
                             {
@@ -466,10 +466,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
                     switch (_taskSettings.Metadata.FileModifiedDateOptions)
                     {
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.CurrentSystemDateTime:
+                        case MetadataSystemDateUpdateOptions.CurrentSystemDateTime:
                             _fileTimeLastModified = DateTime.Now;
                             break;
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.SpecifiedDateValue:
+                        case MetadataSystemDateUpdateOptions.SpecifiedDateValue:
                             _fileTimeLastModified = DateTime.MinValue;
                             try
                             {
@@ -481,7 +481,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 _fileTimeLastModified = DateTime.Now;
                             }
                             break;
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.ColumnOptions:
+                        case MetadataSystemDateUpdateOptions.ColumnOptions:
                             _fileTimeLastModified = DateTime.Now;
                             if (_metadataRow != null)
                             {
@@ -514,9 +514,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 }
                             }
                             break;
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.SourceCreatedDateTime:
+                        case MetadataSystemDateUpdateOptions.SourceCreatedDateTime:
                         // Both source options read the source last-modified time for this field.
-                        case Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions.SourceLastModifiedDateTime:
+                        case MetadataSystemDateUpdateOptions.SourceLastModifiedDateTime:
                             string strCreVal = "";
                             try
                             {

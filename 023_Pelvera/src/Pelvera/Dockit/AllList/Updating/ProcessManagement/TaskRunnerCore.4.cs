@@ -221,19 +221,19 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     // no version suppression.
                                     switch (_taskSettings.Metadata.ItemAction)
                                     {
-                                        case Model.ItemActionOptions.CreateNew:
+                                        case ItemActionOptions.CreateNew:
                                             _action = ItemActionOptions.CreateNew;
                                             break;
-                                        case Model.ItemActionOptions.UpdateOrCreate:
+                                        case ItemActionOptions.UpdateOrCreate:
                                             _action = ItemActionOptions.UpdateOrCreate;
                                             break;
-                                        case Model.ItemActionOptions.OverwriteItem:
+                                        case ItemActionOptions.OverwriteItem:
                                             _action = ItemActionOptions.OverwriteItem;
                                             break;
-                                        case Model.ItemActionOptions.OverwriteVersion:
+                                        case ItemActionOptions.OverwriteVersion:
                                             _action = ItemActionOptions.Update;
                                             break;
-                                        case Model.ItemActionOptions.Delete:
+                                        case ItemActionOptions.Delete:
                                             _action = ItemActionOptions.Delete;
                                             break;
                                         // An unrecognised setting is logged and the base action

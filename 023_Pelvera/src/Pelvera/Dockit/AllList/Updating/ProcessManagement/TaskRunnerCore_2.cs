@@ -216,11 +216,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     this._taskSettings.Metadata.ImportFolderCreatedDate = this._mappingSettings.MetadataSettings.ImportFolderCreatedDate;
                     // In the other task types, the date options come from the mapping settings and
                     // are copied into the task settings before SetSystemDates reads them.
-                    this._taskSettings.Metadata.FolderCreatedDateOptions = this._mappingSettings.MetadataSettings.FolderCreatedDateOptions;
+                    this._taskSettings.Metadata.FolderCreatedDateOptions = this._mappingSettings.MetadataSettings.FolderCreatedDateOptions.ToTaskOption();
                     this._taskSettings.Metadata.FolderCreatedDate = this._mappingSettings.MetadataSettings.FolderCreatedDate;
 
                     this._taskSettings.Metadata.ImportFolderModifiedDate = this._mappingSettings.MetadataSettings.ImportFolderModifiedDate;
-                    this._taskSettings.Metadata.FolderModifiedDateOptions = this._mappingSettings.MetadataSettings.FolderModifiedDateOptions;
+                    this._taskSettings.Metadata.FolderModifiedDateOptions = this._mappingSettings.MetadataSettings.FolderModifiedDateOptions.ToTaskOption();
                     this._taskSettings.Metadata.FolderModifiedDate = this._mappingSettings.MetadataSettings.FolderModifiedDate;
                     this.SetSystemDates(targetFolder);
                 }
@@ -232,13 +232,13 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 else if (!((this._mappingSettings == null)))
                 {
                     this._taskSettings.Metadata.ImportFolderCreatedBy = this._mappingSettings.MetadataSettings.ImportFolderCreatedBy;
-                    this._taskSettings.Metadata.FolderCreatedByOptions = this._mappingSettings.MetadataSettings.FolderCreatedByOptions;
+                    this._taskSettings.Metadata.FolderCreatedByOptions = this._mappingSettings.MetadataSettings.FolderCreatedByOptions.ToTaskOption();
                     this._taskSettings.Metadata.FolderCreatedBy = this._mappingSettings.MetadataSettings.FolderCreatedBy;
 
                     // The modified-by import flag is taken from ImportFileModifiedBy, while every
                     // other value here comes from a Folder setting.
                     this._taskSettings.Metadata.ImportFolderModifiedBy = this._mappingSettings.MetadataSettings.ImportFileModifiedBy;
-                    this._taskSettings.Metadata.FolderModifiedByOptions = this._mappingSettings.MetadataSettings.FolderModifiedByOptions;
+                    this._taskSettings.Metadata.FolderModifiedByOptions = this._mappingSettings.MetadataSettings.FolderModifiedByOptions.ToTaskOption();
                     this._taskSettings.Metadata.FolderModifiedBy = this._mappingSettings.MetadataSettings.FolderModifiedBy;
 
                     this.SetSystemUsers(targetFolder);
@@ -259,9 +259,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 else if (!((this._mappingSettings == null)))
                 {
                     this._contentApprovalStatusErrorDescription = this.CheckServiceStatusForContentApproval(true, this._destinationList);
-                    this._taskSettings.Metadata.FolderContentApprovalStatus = this._mappingSettings.MetadataSettings.FolderContentApprovalStatus;
+                    this._taskSettings.Metadata.FolderContentApprovalStatus = this._mappingSettings.MetadataSettings.FolderContentApprovalStatus.ToTaskOption();
                     this._taskSettings.Metadata.FolderContentApprovalStatusColumnName = this._mappingSettings.MetadataSettings.FolderContentApprovalStatusColumnName;
-                    this._taskSettings.Metadata.FolderApproverCommentsOption = this._mappingSettings.MetadataSettings.FolderApproverCommentsOption;
+                    this._taskSettings.Metadata.FolderApproverCommentsOption = this._mappingSettings.MetadataSettings.FolderApproverCommentsOption.ToTaskOption();
                     this._taskSettings.Metadata.FolderContentApprovalStatusComment = this._mappingSettings.MetadataSettings.FolderContentApprovalStatusComment;
 
                 }
@@ -301,7 +301,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 break;
                             default:
                                 this._contentApprovalStatusErrorDescription = string.Empty;
-                                this._contentApprovalStatus = this._taskSettings.Metadata.FolderContentApprovalStatus;
+                                this._contentApprovalStatus = this._taskSettings.Metadata.FolderContentApprovalStatus.ToServiceStatus();
                                 this._contentApprovalStatusComment = string.Empty;
                                 break;
                         }
@@ -558,7 +558,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         // only when that rule imports on "not satisfied".
                         if ((this._taskType == i.к()))
                         {
-                            if ((this._action == TaskRunnerCore.ItemActionOptions.Delete))
+                            if ((this._action == ItemActionOptions.Delete))
                             {
                                 if ((!this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied))
                                 {
