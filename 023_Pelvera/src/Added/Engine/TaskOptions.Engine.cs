@@ -1,163 +1,118 @@
 // The task settings' option names as the list updater engine (ProcessManagement/TaskRunnerCore*.cs, ListDetailsCache.cs)
 // reads them. The engine compares the task's metadata options (TaskSettings.Metadata: 020's Pelvera.DocKIT.Controls
 // options) by another version's names, Metadata…Options (which 023's Pelvera.DMS.Controls holds as the mapping's own
-// enums): within the engine's namespace these classes name the task's option values so. Each switch of the engine keeps
-// its labels apart. The mapping's options (Pelvera.DMS.Controls) come over to the task's by ToTaskOption; the task's
-// approval status goes to the metadata service by ToServiceStatus.
+// enums). The list updater's own dialogs (022 MetadataOptionsDialog, ColumnMapping) store those Pelvera.DMS.Controls
+// values in the task's fields by number, so within the engine's namespace these classes name the task's option values by
+// those numbers; each switch of the engine keeps its labels apart. The mapping's options come over to the task's by
+// ToTaskOption; the task's approval status goes to the metadata service by ToServiceStatus.
 using System;
 using System.Collections.Generic;
 using Pelvera.DocKIT.Controls;
-using DmsControls = Pelvera.DMS.Controls;
+using DmsDate = Pelvera.DMS.Controls.MetadataSystemDateUpdateOptions;
+using DmsUser = Pelvera.DMS.Controls.MetadataSystemUserUpdateOptions;
+using DmsContentType = Pelvera.DMS.Controls.MetadataContentTypeOptions;
+using DmsStatus = Pelvera.DMS.Controls.MetadataContentApprovalStatusOptions;
+using DmsComment = Pelvera.DMS.Controls.MetadataApproverCommentOptions;
 using SPContentApprovalStatusType = Pelvera.XPlica.Exporting.XPlicaListManagement12.SPContentApprovalStatusType;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
     internal static class MetadataSystemDateUpdateOptions
     {
-        internal const SystemDateUpdateOptions UpdateUsingColumn = SystemDateUpdateOptions.MetadataFileColumn;
+        internal const SystemDateUpdateOptions UpdateUsingColumn = (SystemDateUpdateOptions)DmsDate.SpecificColumn;
         // TaskRunnerCore.12's switch (SetSystemDates)
-        internal const SystemDateUpdateOptions CurrentSystemDateTime = SystemDateUpdateOptions.CurrentSystemDate;
-        internal const SystemDateUpdateOptions SpecifiedDateValue = SystemDateUpdateOptions.UseSpecifiedValue;
-        internal const SystemDateUpdateOptions ColumnOptions = SystemDateUpdateOptions.MetadataFileColumn;
-        internal const SystemDateUpdateOptions SourceCreatedDateTime = SystemDateUpdateOptions.FileSystem;
-        internal const SystemDateUpdateOptions SourceLastModifiedDateTime = SystemDateUpdateOptions.ModifiedDate;
+        internal const SystemDateUpdateOptions CurrentSystemDateTime = (SystemDateUpdateOptions)DmsDate.CurrentSystemDateTime;
+        internal const SystemDateUpdateOptions SpecifiedDateValue = (SystemDateUpdateOptions)DmsDate.Specific;
+        internal const SystemDateUpdateOptions ColumnOptions = (SystemDateUpdateOptions)DmsDate.SpecificColumn;
+        internal const SystemDateUpdateOptions SourceCreatedDateTime = (SystemDateUpdateOptions)DmsDate.SourceCreatedDateTime;
+        internal const SystemDateUpdateOptions SourceLastModifiedDateTime = (SystemDateUpdateOptions)DmsDate.SourceLastModifiedDateTime;
         // TaskRunnerCore.14's switches (the folder's dates)
-        internal const SystemDateUpdateOptions ImportDate = SystemDateUpdateOptions.FileSystem;
-        internal const SystemDateUpdateOptions UserDate = SystemDateUpdateOptions.UseSpecifiedValue;
-        internal const SystemDateUpdateOptions DateFromMetadata = SystemDateUpdateOptions.MetadataFileColumn;
-        internal const SystemDateUpdateOptions UseOtherDate = SystemDateUpdateOptions.UseAsDestination;
-        internal const SystemDateUpdateOptions CurrentDocumentModifiedDate = SystemDateUpdateOptions.UseValueInLastVersion;
+        internal const SystemDateUpdateOptions ImportDate = CurrentSystemDateTime;
+        internal const SystemDateUpdateOptions UserDate = SpecifiedDateValue;
+        internal const SystemDateUpdateOptions DateFromMetadata = ColumnOptions;
+        internal const SystemDateUpdateOptions UseOtherDate = SourceCreatedDateTime;
+        internal const SystemDateUpdateOptions CurrentDocumentModifiedDate = SourceLastModifiedDateTime;
     }
 
     internal static class MetadataSystemUserUpdateOptions
     {
-        internal const SystemUserUpdateOptions UpdateSystemUserUsingColumnValue = SystemUserUpdateOptions.MetadataFileColumn;
+        internal const SystemUserUpdateOptions UpdateSystemUserUsingColumnValue = (SystemUserUpdateOptions)DmsUser.SpecificColumn;
         // TaskRunnerCore.13's switches (SetSystemUsers)
-        internal const SystemUserUpdateOptions DoNotUpdate = SystemUserUpdateOptions.None;
-        internal const SystemUserUpdateOptions Static = SystemUserUpdateOptions.UseSpecifiedValue;
-        internal const SystemUserUpdateOptions Metadata = SystemUserUpdateOptions.MetadataFileColumn;
-        internal const SystemUserUpdateOptions SourceCreated = SystemUserUpdateOptions.UseAsDestination;
-        internal const SystemUserUpdateOptions SourceModified = SystemUserUpdateOptions.UseValueInLastVersion;
+        internal const SystemUserUpdateOptions DoNotUpdate = (SystemUserUpdateOptions)DmsUser.None;
+        internal const SystemUserUpdateOptions Static = (SystemUserUpdateOptions)DmsUser.Specific;
+        internal const SystemUserUpdateOptions Metadata = (SystemUserUpdateOptions)DmsUser.SpecificColumn;
+        internal const SystemUserUpdateOptions SourceCreated = (SystemUserUpdateOptions)DmsUser.SourceCreated;
+        internal const SystemUserUpdateOptions SourceModified = (SystemUserUpdateOptions)DmsUser.SourceModified;
         // TaskRunnerCore.15's switches (the folder's users)
-        internal const SystemUserUpdateOptions NotToUpdate = SystemUserUpdateOptions.None;
-        internal const SystemUserUpdateOptions FixedValue = SystemUserUpdateOptions.UseSpecifiedValue;
-        internal const SystemUserUpdateOptions LookupField = SystemUserUpdateOptions.SharePointColumn;
-        internal const SystemUserUpdateOptions SystemDateTime = SystemUserUpdateOptions.Applying_Current_User;
-        internal const SystemUserUpdateOptions UserOrGroupLookupField = SystemUserUpdateOptions.UseMapping;
+        internal const SystemUserUpdateOptions NotToUpdate = DoNotUpdate;
+        internal const SystemUserUpdateOptions FixedValue = Static;
+        internal const SystemUserUpdateOptions LookupField = Metadata;
+        internal const SystemUserUpdateOptions SystemDateTime = SourceCreated;
+        internal const SystemUserUpdateOptions UserOrGroupLookupField = SourceModified;
     }
 
     internal static class MetadataContentTypeOptions
     {
-        internal const ContentTypeOptions UpdateToTheSpecified = ContentTypeOptions.FromMetadata;
-        internal const ContentTypeOptions SourceContentType = ContentTypeOptions.ReadFromFile;
-        internal const ContentTypeOptions Function = ContentTypeOptions.Usefunction;
-        internal const ContentTypeOptions Metadata = ContentTypeOptions.FromMetadata;
-        internal const ContentTypeOptions NotToUpdate = ContentTypeOptions.DoNotUpdate;
-        internal const ContentTypeOptions FixedValue = ContentTypeOptions.Specified;
-        internal const ContentTypeOptions LookupField = ContentTypeOptions.LookupSetting;
+        internal const ContentTypeOptions UpdateToTheSpecified = (ContentTypeOptions)DmsContentType.SpecificColumn;
+        internal const ContentTypeOptions SourceContentType = (ContentTypeOptions)DmsContentType.SourceContentType;
+        internal const ContentTypeOptions Function = (ContentTypeOptions)DmsContentType.Function;
+        internal const ContentTypeOptions Metadata = (ContentTypeOptions)DmsContentType.SpecificColumn;
+        internal const ContentTypeOptions NotToUpdate = (ContentTypeOptions)DmsContentType.Default;
+        internal const ContentTypeOptions FixedValue = (ContentTypeOptions)DmsContentType.Specific;
+        internal const ContentTypeOptions LookupField = Metadata;
     }
 
     internal static class ExportFolderContetntTypeOption
     {
-        internal const ContentTypeOptions Ignore = ContentTypeOptions.IgnoreProperty;
+        internal const ContentTypeOptions Ignore = (ContentTypeOptions)DmsContentType.None;
     }
 
     internal static class MetadataContentApprovalStatusOptions
     {
-        internal const ContentApprovalStatusOptions DoNotImport = ContentApprovalStatusOptions.DoNotUpdate;
-        internal const ContentApprovalStatusOptions WriteStatusToTheColumn = ContentApprovalStatusOptions.MetadataFileColumn;
+        // The dialog's UseDefault: the list's own status handling, so no status is sent.
+        internal const ContentApprovalStatusOptions DoNotImport = (ContentApprovalStatusOptions)DmsStatus.Default;
+        internal const ContentApprovalStatusOptions WriteStatusToTheColumn = (ContentApprovalStatusOptions)DmsStatus.SpecificColumn;
         // TaskRunnerCore.10's switch: the file's own status, or the status column of the matched row
-        internal const ContentApprovalStatusOptions UseMetadataFromFile = ContentApprovalStatusOptions.FromCustomProperty;
-        internal const ContentApprovalStatusOptions UseDefaultStatus = ContentApprovalStatusOptions.MetadataFileColumn;
+        internal const ContentApprovalStatusOptions UseMetadataFromFile = (ContentApprovalStatusOptions)DmsStatus.CustomProperties;
+        internal const ContentApprovalStatusOptions UseDefaultStatus = WriteStatusToTheColumn;
         // TaskRunnerCore_2's switch: keep the folder's status, or the status column
-        internal const ContentApprovalStatusOptions UseHistory = ContentApprovalStatusOptions.Preserve;
-        internal const ContentApprovalStatusOptions UseColumn = ContentApprovalStatusOptions.MetadataFileColumn;
-        internal const ContentApprovalStatusOptions Fixed = ContentApprovalStatusOptions.UseSpecifiedValue;
+        internal const ContentApprovalStatusOptions UseHistory = (ContentApprovalStatusOptions)DmsStatus.DoNothing;
+        internal const ContentApprovalStatusOptions UseColumn = WriteStatusToTheColumn;
+        internal const ContentApprovalStatusOptions Fixed = (ContentApprovalStatusOptions)DmsStatus.Specific;
     }
 
     internal static class MetadataApproverCommentOptions
     {
-        internal const ApproverCommentOptions None = ApproverCommentOptions.None;
-        internal const ApproverCommentOptions UseDefault = ApproverCommentOptions.None;
-        internal const ApproverCommentOptions UseMetadata = ApproverCommentOptions.MetadataFileColumn;
-        internal const ApproverCommentOptions UseColumn = ApproverCommentOptions.MetadataFileColumn;
-        internal const ApproverCommentOptions WriteCommentToTheColumn = ApproverCommentOptions.MetadataFileColumn;
+        internal const ApproverCommentOptions None = (ApproverCommentOptions)DmsComment.None;
+        internal const ApproverCommentOptions UseDefault = (ApproverCommentOptions)DmsComment.Default;
+        internal const ApproverCommentOptions UseMetadata = (ApproverCommentOptions)DmsComment.SpecificColumn;
+        internal const ApproverCommentOptions UseColumn = UseMetadata;
+        internal const ApproverCommentOptions WriteCommentToTheColumn = UseMetadata;
     }
 
     internal static class EngineOptionConversions
     {
-        internal static SystemDateUpdateOptions ToTaskOption(this DmsControls.MetadataSystemDateUpdateOptions option)
-        {
-            switch (option)
-            {
-                case DmsControls.MetadataSystemDateUpdateOptions.CurrentSystemDateTime: return SystemDateUpdateOptions.CurrentSystemDate;
-                case DmsControls.MetadataSystemDateUpdateOptions.Specific: return SystemDateUpdateOptions.UseSpecifiedValue;
-                case DmsControls.MetadataSystemDateUpdateOptions.SpecificColumn: return SystemDateUpdateOptions.MetadataFileColumn;
-                case DmsControls.MetadataSystemDateUpdateOptions.Function: return SystemDateUpdateOptions.UseFunction;
-                case DmsControls.MetadataSystemDateUpdateOptions.CustomProperties: return SystemDateUpdateOptions.CustomProperty;
-                default: return SystemDateUpdateOptions.None;
-            }
-        }
+        // The mapping's options come over by their numbers, as the list updater's dialogs store them in the task.
+        internal static SystemDateUpdateOptions ToTaskOption(this DmsDate option) { return (SystemDateUpdateOptions)(int)option; }
 
-        internal static SystemUserUpdateOptions ToTaskOption(this DmsControls.MetadataSystemUserUpdateOptions option)
-        {
-            switch (option)
-            {
-                case DmsControls.MetadataSystemUserUpdateOptions.CurrentContributor: return SystemUserUpdateOptions.Applying_Current_User;
-                case DmsControls.MetadataSystemUserUpdateOptions.Specific: return SystemUserUpdateOptions.UseSpecifiedValue;
-                case DmsControls.MetadataSystemUserUpdateOptions.SpecificColumn: return SystemUserUpdateOptions.MetadataFileColumn;
-                case DmsControls.MetadataSystemUserUpdateOptions.Function: return SystemUserUpdateOptions.UseFunction;
-                case DmsControls.MetadataSystemUserUpdateOptions.CustomProperties: return SystemUserUpdateOptions.CustomProperty;
-                default: return SystemUserUpdateOptions.None;
-            }
-        }
+        internal static SystemUserUpdateOptions ToTaskOption(this DmsUser option) { return (SystemUserUpdateOptions)(int)option; }
 
-        // The mapping's content type options keep the task's values (MappingModel.cs).
-        internal static ContentTypeOptions ToTaskOption(this DmsControls.MetadataContentTypeOptions option)
-        {
-            return (ContentTypeOptions)(int)option;
-        }
+        internal static ContentTypeOptions ToTaskOption(this DmsContentType option) { return (ContentTypeOptions)(int)option; }
 
-        internal static ContentApprovalStatusOptions ToTaskOption(this DmsControls.MetadataContentApprovalStatusOptions option)
-        {
-            switch (option)
-            {
-                case DmsControls.MetadataContentApprovalStatusOptions.Specific: return ContentApprovalStatusOptions.UseSpecifiedValue;
-                case DmsControls.MetadataContentApprovalStatusOptions.SpecificColumn: return ContentApprovalStatusOptions.MetadataFileColumn;
-                case DmsControls.MetadataContentApprovalStatusOptions.Function: return ContentApprovalStatusOptions.UseFunction;
-                case DmsControls.MetadataContentApprovalStatusOptions.CustomProperties: return ContentApprovalStatusOptions.FromCustomProperty;
-                case DmsControls.MetadataContentApprovalStatusOptions.DoNothing: return ContentApprovalStatusOptions.DoNothing;
-                case DmsControls.MetadataContentApprovalStatusOptions.Approved: return ContentApprovalStatusOptions.Approved;
-                case DmsControls.MetadataContentApprovalStatusOptions.Rejected: return ContentApprovalStatusOptions.Denied;
-                case DmsControls.MetadataContentApprovalStatusOptions.Pending: return ContentApprovalStatusOptions.Pending;
-                case DmsControls.MetadataContentApprovalStatusOptions.Draft: return ContentApprovalStatusOptions.Draft;
-                case DmsControls.MetadataContentApprovalStatusOptions.Scheduled: return ContentApprovalStatusOptions.Scheduled;
-                default: return ContentApprovalStatusOptions.None;
-            }
-        }
+        internal static ContentApprovalStatusOptions ToTaskOption(this DmsStatus option) { return (ContentApprovalStatusOptions)(int)option; }
 
-        internal static ApproverCommentOptions ToTaskOption(this DmsControls.MetadataApproverCommentOptions option)
-        {
-            switch (option)
-            {
-                case DmsControls.MetadataApproverCommentOptions.Specific: return ApproverCommentOptions.UseSpecifiedValue;
-                case DmsControls.MetadataApproverCommentOptions.SpecificColumn: return ApproverCommentOptions.MetadataFileColumn;
-                case DmsControls.MetadataApproverCommentOptions.Function: return ApproverCommentOptions.UseFunction;
-                case DmsControls.MetadataApproverCommentOptions.CustomProperties: return ApproverCommentOptions.FromCustomProperty;
-                default: return ApproverCommentOptions.None;
-            }
-        }
+        internal static ApproverCommentOptions ToTaskOption(this DmsComment option) { return (ApproverCommentOptions)(int)option; }
 
         // A fixed status option is the status the metadata service sets; any other option sets none.
         internal static SPContentApprovalStatusType ToServiceStatus(this ContentApprovalStatusOptions option)
         {
-            switch (option)
+            switch ((DmsStatus)(int)option)
             {
-                case ContentApprovalStatusOptions.Approved: return SPContentApprovalStatusType.Approved;
-                case ContentApprovalStatusOptions.Denied: return SPContentApprovalStatusType.Denied;
-                case ContentApprovalStatusOptions.Pending: return SPContentApprovalStatusType.Pending;
-                case ContentApprovalStatusOptions.Draft: return SPContentApprovalStatusType.Draft;
-                case ContentApprovalStatusOptions.Scheduled: return SPContentApprovalStatusType.Scheduled;
+                case DmsStatus.Approved: return SPContentApprovalStatusType.Approved;
+                case DmsStatus.Rejected: return SPContentApprovalStatusType.Denied;
+                case DmsStatus.Pending: return SPContentApprovalStatusType.Pending;
+                case DmsStatus.Draft: return SPContentApprovalStatusType.Draft;
+                case DmsStatus.Scheduled: return SPContentApprovalStatusType.Scheduled;
                 default: return SPContentApprovalStatusType.NoStatus;
             }
         }
