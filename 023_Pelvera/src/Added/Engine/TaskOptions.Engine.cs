@@ -118,10 +118,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
     }
 
-    // Task types, mapping source types and field types the engine compares strings with (each text its own name).
+    // Task types, mapping source types and field types the engine compares strings with. The updating task is the one
+    // whose values come from a metadata file through a mapping (its fallbacks apply to it).
     internal static class ImportTaskType
     {
-        internal const string Import = nameof(Import);
+        internal const string Import = Pelvera.DocKIT.AllList.Updating.ListManagement.AllListUpdatingTask;
     }
 
     internal static class TaskType
@@ -136,11 +137,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal string Value { get; }
     }
 
-    // The column mapping's source kinds (Pelvera.DMS.Controls.MappingColumns.type).
+    // The column mapping's source kinds (Pelvera.DMS.Controls.MappingColumns.type), as TaskSettings writes them.
     internal static class MappingTypes
     {
-        internal const string SpecificValue = nameof(SpecificValue);
-        internal const string Function = nameof(Function);
+        internal const string SpecificValue = Pelvera.DocKIT.AllList.Updating.ListManagement.Specific;
+        internal const string Function = Pelvera.DocKIT.AllList.Updating.ListManagement.Function;
     }
 
     // A destination column's and a rule's field type (MetadataSubRules.Type): SharePoint's type names.
@@ -185,10 +186,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
     }
 
+    // The lookup file's columns read by the fields' titles (TaskRunnerCore.16): the mapping by the same column names.
     internal static class TaskMappingOption
     {
         internal const Pelvera.DocKIT.AllList.Updating.Model.MappingOptions LookupFileSeperately =
-            Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.UseModel;
+            Pelvera.DocKIT.AllList.Updating.Model.MappingOptions.SameColumnName;
     }
 
     internal enum ContentApprovalStatus { None, Approved, Denied, Pending, Draft, Scheduled }
@@ -258,7 +260,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
 {
     internal static class DeleteTaskRunner
     {
-        internal const string TaskType = "Delete";
+        internal const string TaskType = Pelvera.DocKIT.AllList.Updating.ListManagement.AllListDeletionTask;
     }
 }
 
