@@ -1,5 +1,6 @@
 // The engine's own small rule types: how a metadata or delete rule check came out (TaskRunnerCore.2/.10, TaskRunnerCore_2
-// names it TaskRunnerCore.MetadataRuleValidationResult) and a "changed" rule's watched date column (TaskRunnerCore.cs/.2).
+// names it TaskRunnerCore.MetadataRuleValidationResult), a "changed" rule's watched date column (TaskRunnerCore.cs/.2) and
+// where a function's value comes from (TaskRunnerCore.7; the same three sources as 010's importer names).
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
     partial class TaskRunnerCore
@@ -27,5 +28,13 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public string ColumnName { get; private set; }
 
         public bool IsCreated { get; private set; }
+    }
+
+    /// <summary>Where a metadata value comes from.</summary>
+    public enum PropertyType
+    {
+        CustomProperty,
+        FileProperty,
+        MetaDataProperty
     }
 }
