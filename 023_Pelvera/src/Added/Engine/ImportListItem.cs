@@ -15,6 +15,6 @@ namespace Pelvera.Dockit.AllList.Updating.Model
         TaskExecuteType TaskExecuteType { get; }
 
         /// <summary>The user ID of the item's last editor.</summary>
-        string ModifiedById { get; }
+        int ModifiedById { get; }
     }
 }

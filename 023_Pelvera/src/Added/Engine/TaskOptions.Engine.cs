@@ -207,7 +207,6 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal const string Error = nameof(Error);
     }
 
-    internal enum PropertyType { CustomProperty, FileProperty, MetaDataProperty }
 
     // Thrown by the taxonomy value splitter (TaskRunnerCore.8) for a value it can't split into terms; its callers skip the value.
     internal class ExceptionUnSupportedTaxonomyFieldValue : Exception
