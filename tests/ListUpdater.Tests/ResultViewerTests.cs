@@ -26,7 +26,7 @@ namespace ListUpdater.Tests
                 UpdateRunnerJobTests.Run(root);
 
                 string logFolder = Path.Combine(root.Path, "ActivityLogFolder");
-                var viewer = new UpdateRunner("", "", null, SPAuthenticationMode.Claims);
+                var viewer = new Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerCore("", "", null, SPAuthenticationMode.Claims, null);
                 viewer.ListItemProcessCountSet.ReadXml(Path.Combine(logFolder, "ListItemProcessCountFile"));
                 viewer.LibrarySettingsSet.ReadXml(Path.Combine(logFolder, "ListSettingsFile"));
 

@@ -13,7 +13,7 @@ using Xunit;
 namespace ListUpdater.Tests
 {
     /// <summary>
-    /// The list updater's batch run through UpdateRunner against the SharePoint stand-in: a saved batch task
+    /// The list updater's batch run through its engine TaskRunnerCore against the SharePoint stand-in: a saved batch task
     /// whose CSV file names each item by ID (CSV_ID) and gives its new field values.
     /// </summary>
     public class UpdateRunnerJobTests
@@ -75,7 +75,7 @@ namespace ListUpdater.Tests
 
         internal static RunTaskResult Run(DataRoot root)
         {
-            var runner = new UpdateRunner(TaskName, ListManagement.AllListUpdatingBatchMode, null, SPAuthenticationMode.Windows);
+            var runner = new Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerCore(TaskName, ListManagement.AllListUpdatingBatchMode, null, SPAuthenticationMode.Windows, null);
             Assert.True(runner.CreateTaskActivityPersistance(root.Path));
             try
             {

@@ -1,6 +1,6 @@
 ' The list updater's runner under the name that MigrationProgressForm creates it by (missing from the
-' first commit): part 023's UpdateRunner, given the progress form's runner contract (AppSupport.ITaskRunner).
-' The runner's progress reports (FilePolled) reach the form as ProgressChanged, and its result is handed
+' first commit): part 023's engine TaskRunnerCore, given the progress form's runner contract (AppSupport.ITaskRunner).
+' The engine's status updates (TaskRunnerStatusUpdate) reach the form as ProgressChanged, and its result is handed
 ' on as the form's Pelvera.DocKIT.RunTaskResult.
 Imports System.Net
 Imports Pelvera.SharePoint.Remoting.RequestManagement
@@ -9,20 +9,20 @@ Imports UpdaterResult = Pelvera.DocKIT.AllList.RunTaskResult
 Namespace TaskRunners
 
     Public Class ListTaskRunner
-        Inherits Pelvera.DocKIT.AllList.Updating.UpdateRunner
+        Inherits Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerCore
         Implements AppSupport.ITaskRunner
 
         Private ReadOnly _events As New AppSupport.TaskEventSource
 
         Public Sub New(ByVal taskName As String, ByVal taskType As String, ByVal credentials As ICredentials, ByVal authMode As SPAuthenticationMode)
-            MyBase.New(taskName, taskType, credentials, authMode)
-            AddHandler MyBase.TaskRunnerEventSource.FilePolled, AddressOf OnFilePolled
+            MyBase.New(taskName, taskType, credentials, authMode, Nothing)
+            AddHandler MyBase.TaskRunnerEventSource.TaskRunnerStatusUpdate, AddressOf OnStatusUpdate
         End Sub
 
         ''' <summary>The runner works in one stage, the form's update stage (1).</summary>
-        Private Sub OnFilePolled(ByVal sender As Object, ByVal e As Pelvera.DocKIT.AllList.FilePollEventArgs)
-            _events.OnProgressChanged(New AppSupport.ProgressEventArgs(1, e.OverallProgress, e.Activity, String.Empty, _
-                                                                       String.Empty, e.ErrorMessage, String.Empty, String.Empty))
+        Private Sub OnStatusUpdate(ByVal sender As Object, ByVal e As Pelvera.DocKIT.TaskRunnerStatusUpdateEventArgs)
+            _events.OnProgressChanged(New AppSupport.ProgressEventArgs(1, e.OverallPercentageCompleted, e.ActionName, String.Empty, _
+                                                                       String.Empty, String.Empty, String.Empty, String.Empty))
         End Sub
 
         Private ReadOnly Property FormEventSource() As AppSupport.TaskEventSource Implements AppSupport.ITaskRunner.TaskRunnerEventSource
