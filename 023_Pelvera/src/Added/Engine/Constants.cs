@@ -48,8 +48,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal const string ContainsData = nameof(ContainsData);
         internal const string ContainsInternal = nameof(ContainsInternal);
         internal const string CreateTempFile = nameof(CreateTempFile);
-        internal const string CurrentTaskSettings = nameof(CurrentTaskSettings);
-        internal const string CurrentTaskSettingsCSV = nameof(CurrentTaskSettingsCSV);
+        // The run's copy of its task is a task folder (TaskRunnerCore.6): the names 020's TaskBase gives a task's settings
+        // file (TaskSettingsFile) and items file (TaskSettingsCSVFile), under which the results viewer reads the copy.
+        internal static string CurrentTaskSettings => Pelvera.DocKIT.AllList.Updating.MigrationSettings.Constants.FileNames.Task;
+        internal static string CurrentTaskSettingsCSV => "ItemsToImport.CSV";
         internal const string DateComparer = nameof(DateComparer);
         internal const string DeepCloseBracket = nameof(DeepCloseBracket);
         internal const string DeepOpenBracket = nameof(DeepOpenBracket);

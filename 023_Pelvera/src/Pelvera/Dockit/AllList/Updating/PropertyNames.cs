@@ -6,7 +6,8 @@ namespace Pelvera.DocKIT.AllList.Updating
     /// </summary>
     internal static class PropertyNames
     {
-        internal static string ActivityLogFolder => nameof(ActivityLogFolder);
+        // The run's log folder, joined to the folder a runner is handed by + (TaskRunnerCore.17): it carries its separators.
+        internal static string ActivityLogFolder => System.IO.Path.DirectorySeparatorChar + nameof(ActivityLogFolder) + System.IO.Path.DirectorySeparatorChar;
         internal static string ActivityLogTable => nameof(ActivityLogTable);
         internal static string ErrorActivityLogTable => nameof(ErrorActivityLogTable);
         internal static string ActionTime => nameof(ActionTime);
@@ -46,7 +47,8 @@ namespace Pelvera.DocKIT.AllList.Updating
         internal static string NoObjectFound => nameof(NoObjectFound);
         internal static string OverallItemCount => nameof(OverallItemCount) + " {0} {1}";
         internal static string TaskFinished => nameof(TaskFinished);
-        internal static string TaskRunUpdationFolder => nameof(TaskRunUpdationFolder);
+        // The run's copy of its task (TaskRunnerCore.6), in the log folder under the name the results viewer reads it by.
+        internal static string TaskRunUpdationFolder => ActivityLogFolder + MigrationSettings.Constants.FileNames.TaskOptionsFileName + System.IO.Path.DirectorySeparatorChar;
         internal static string UIUpdationError => nameof(UIUpdationError);
         internal static string UserError => nameof(UserError);
         internal static string Warning => nameof(Warning);

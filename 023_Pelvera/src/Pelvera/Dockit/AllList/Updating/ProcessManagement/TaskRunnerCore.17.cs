@@ -292,8 +292,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             bool isSuccess = false;
             try
             {
-                // The activity path is used as a prefix and joined without a separator, so it must
-                // already end with one.
+                // The activity path is used as a prefix; the folder names joined to it carry their
+                // separators.
                 _activityLogPath = activityLogPath + PropertyNames.ActivityLogFolder;
                 _taskRunUpdationPath = activityLogPath + PropertyNames.TaskRunUpdationFolder;
                 if (!Directory.Exists(_activityLogPath))
