@@ -1021,8 +1021,9 @@ Friend NotInheritable Class Constants
     Public Shared Function [LoggedInAccount]() As String
         Return NameOf([LoggedInAccount])
     End Function
+    ' The task type whose settings the summary lists as a lookup file's (TaskSummaryViewer): the library (batch) wizard's.
     Public Shared Function [Lookup]() As String
-        Return NameOf([Lookup])
+        Return Wizards.TaskWizardManager.LibraryTaskTypeName()
     End Function
     Public Shared Function [MappingTemples]() As String
         Return NameOf([MappingTemples])

@@ -4,7 +4,7 @@
 Namespace Pelvera.Dockit.AllList.UIManagement.Wizards
 
     Partial Public Class TaskWizardManager
-        Private Shared Function LibraryTaskTypeName() As String
+        Friend Shared Function LibraryTaskTypeName() As String
             Return NameOf(LibraryTaskTypeName)
         End Function
         Private Shared Function LibraryActionPrefix() As String
