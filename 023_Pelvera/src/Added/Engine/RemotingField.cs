@@ -223,7 +223,7 @@ namespace Pelvera.SharePoint.Remoting
     }
 
     /// <summary>The web of the destination list: TargetDetails.TempSite.TermStoreManager reaches the site's keyword term store.</summary>
-    internal class ListWeb
+    internal partial class ListWeb
     {
         public ListWeb(Microsoft.SharePoint.Client.ClientContext context)
         {
@@ -254,7 +254,7 @@ namespace Pelvera.SharePoint.Remoting
             public SiteTermStoreManager TermStoreManager { get; private set; }
         }
 
-        internal class SiteTermStoreManager
+        internal partial class SiteTermStoreManager
         {
             private readonly Microsoft.SharePoint.Client.ClientContext _context;
             private TermStoreInfo _store;
@@ -300,7 +300,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
     /// <summary>The list field under the plain name the engine's partials use (TaskRunnerCore.8/.15, TaskRunnerCore_2).</summary>
-    internal class Field : Pelvera.Dockit.AllList.Updating.ListManagement.Field
+    internal partial class Field : Pelvera.Dockit.AllList.Updating.ListManagement.Field
     {
         /// <summary>The remote object model's field read into the engine's field (its name, title, type and rules).</summary>
         public static implicit operator Field(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)

@@ -181,7 +181,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                                         // result is set only when the user map has entries.
                                                         // Otherwise it keeps the kp value from before the
                                                         // loop, which leads to the domain fallback.
-                                                        result = _destinationList.GetParentWeb().SetNullUsersfinUserCollection(targetUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.loginName, ref str);
+                                                        result = _destinationList.GetParentWeb().SetNullUsersfinUserCollection(targetUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref str);
                                                     }
                                                 }
                                                 // A kp or mn result means the user could not be
