@@ -2,8 +2,10 @@
 // RequestManager): the API and cookie settings of a new connection (TaskRunnerCore.4), the walk of a folder's entries
 // that its request handlers collect (TaskRunner.Core's ProcessSPData, TaskRunnerCore.7's SubmitClientRequest, handlers
 // in TaskRunnerCore.18), the stop a handler asks for once the run may not go on (PrepareFilter) and the cancel of the
-// run (TaskRunnerCore.6's RequestReceiver). 032 (VB, a lower layer) can't see the engine's handler contracts, so these
-// stand here as extension methods; the folder's entries are read through the client library (the CSOM stand-in).
+// run (TaskRunnerCore.6's RequestReceiver), the web of the destination list (TaskRunnerCore.6's GetListData, over
+// 032's Connect) and the per-site folder the manager logs its collects into (SetLogFolder). 032 (VB, a lower layer)
+// can't see the engine's handler contracts, so these stand here as extension methods; the folder's entries are read
+// through the client library (the CSOM stand-in).
 // Missing from the first commit.
 using System;
 using System.Collections.Generic;
@@ -19,6 +21,15 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
     {
         // The request types whose collect a handler stopped, per request manager.
         private static readonly ConditionalWeakTable<HttpRequestManager, HashSet<RequestType>> _stopped = new ConditionalWeakTable<HttpRequestManager, HashSet<RequestType>>();
+
+        // The folder each request manager logs its collects into (the run's folder of the site).
+        private static readonly ConditionalWeakTable<HttpRequestManager, string> _logFolders = new ConditionalWeakTable<HttpRequestManager, string>();
+
+        public static void SetLogFolder(this HttpRequestManager requestManager, string logFolder)
+        {
+            _logFolders.Remove(requestManager);
+            _logFolders.Add(requestManager, logFolder);
+        }
 
         public static void SetCsomApiOption(this HttpRequestManager requestManager, bool useCsomApi)
         {
@@ -48,6 +59,19 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             requestManager.CancelRequest(requestType);
         }
 
+        /// <summary>Connects to the web that holds the URL (webUrl gets the web's URL); null when it can't be reached.</summary>
+        public static SharePointWeb GetListData(this HttpRequestManager requestManager, string url, ref string webUrl, Pelvera.Windows.Application.UI.ProcessStatusUpdater updater)
+        {
+            string fileUrl = string.Empty;
+            Pelvera.SharePoint.Remoting.SPWeb web = requestManager.Connect(url, ref fileUrl, updater);
+            if (web == null)
+            {
+                return null;
+            }
+            webUrl = web.Url;
+            return new SharePointWeb(web);
+        }
+
         public static void SubmitClientRequest(this HttpRequestManager requestManager, RequestType requestType, object requestHandler, bool usingResumedRequest)
         {
             requestManager.ProcessSPData(requestType, requestHandler, usingResumedRequest, string.Empty);
@@ -66,6 +90,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             RequestType filter = requestType == RequestType.EnumerateFolders ? RequestType.GetListFolder : RequestType.GetListItem;
             HashSet<RequestType> stopped = _stopped.GetValue(requestManager, key => new HashSet<RequestType>());
             ListItemCollectState endState = ListItemCollectState.EndByComplete;
+            int collected = 0;
 
             request.OnPrepareCollect(0);
             if (stateHandler != null)
@@ -103,6 +128,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     {
                         collector.OnCollect(ToResult(item, isFolder));
                     }
+                    collected++;
                 }
             }
             catch
@@ -121,6 +147,17 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     stateHandler.OnEndCollect(endState);
                 }
                 request.OnEndCollect();
+                Log(requestManager, requestType, request.Url + request.RelativeUrl, collected, endState);
+            }
+        }
+
+        /// <summary>One line per collect in the manager's log folder, when one is set: the request, folder, entries handed on and end.</summary>
+        private static void Log(HttpRequestManager requestManager, RequestType requestType, string folderUrl, int collected, ListItemCollectState endState)
+        {
+            string logFolder;
+            if (_logFolders.TryGetValue(requestManager, out logFolder) && System.IO.Directory.Exists(logFolder))
+            {
+                System.IO.File.AppendAllText(System.IO.Path.Combine(logFolder, "Requests.log"), string.Join("\t", DateTime.Now.ToString("s", CultureInfo.InvariantCulture), requestType.ToString(), folderUrl, collected.ToString(CultureInfo.InvariantCulture), endState.ToString()) + Environment.NewLine);
             }
         }
 
