@@ -232,7 +232,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             // warning. The wording depends on whether approval is enabled on the
                             // destination list.
                             _haswarning = true;
-                            if (_destinationList.IsContentApprovalEnabled())
+                            if (_destinationList.IsContentApprovalEnabled)
                             {
                                 _contentApprovalStatusErrorDescription = "The '" + _taskSettings.Metadata.FileContentApprovalStatus +
                                    "' value specified for setting content approval status could not be used. The file was imported successfully " +
