@@ -27,6 +27,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             SiteUrl = web.WebProperties.WebUrl;
             FolderPath = string.Empty;
             Type = RemoteObjectType.List;
+            Web = new ListWeb(Context);
+            SourceField = new ListSourceSettings();
             foreach (SPField field in list.Fields)
             {
                 Field engineField = new __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339(field);
@@ -35,7 +37,19 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             }
         }
 
-        private Csom.ClientContext Context { get { return _list.ClientContext; } }
+        private Csom.ClientContext _context;
+        private Csom.List _csomList;
+
+        /// <summary>The list's client context: the one the list was read with, else one the connection opens on its web.</summary>
+        private Csom.ClientContext Context
+        {
+            get { return _context ?? (_context = _list.ClientContext ?? _list.RequestManager.CreateClientContext(SiteUrl)); }
+        }
+
+        private Csom.List CsomList
+        {
+            get { return _csomList ?? (_csomList = _list.CSOMList ?? Context.Web.GetList(ServerRelativePath)); }
+        }
 
         /// <summary>What the run's URL named: the list itself (a URL to a file inside it is not a list).</summary>
         public RemoteObjectType Type { get; private set; }
@@ -292,7 +306,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             Csom.CamlQuery query = new Csom.CamlQuery();
             query.ViewXml = "<View Scope=\"RecursiveAll\"><Query><Where><Eq><FieldRef Name=\"FileRef\" /><Value Type=\"Text\">"
                 + System.Security.SecurityElement.Escape(serverRelativeUrl) + "</Value></Eq></Where></Query></View>";
-            Csom.ListItemCollection items = _list.CSOMList.GetItems(query);
+            Csom.ListItemCollection items = CsomList.GetItems(query);
             Context.Load(items);
             Context.ExecuteQuery();
             foreach (Csom.ListItem item in items)

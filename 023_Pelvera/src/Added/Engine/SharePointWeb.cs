@@ -63,13 +63,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         /// <summary>The list at the URL (the list's URL, or a URL inside it), or null when the web holds none there.</summary>
         public SharePointList GetList(string url)
         {
-            string path = url;
-            Uri uri;
-            if (Uri.TryCreate(url, UriKind.Absolute, out uri))
-            {
-                path = Uri.UnescapeDataString(uri.AbsolutePath);
-            }
-            SPList list = _web.GetList(path.TrimEnd('/'));
+            // 032's web finds a list by its absolute URL or one inside it.
+            SPList list = _web.GetList(url.Trim().TrimEnd('/'));
             if (list == null)
             {
                 return null;
