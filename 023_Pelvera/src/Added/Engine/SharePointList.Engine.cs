@@ -76,7 +76,6 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public int UserHourOffset { get { return 0; } }
 
         // The kind the next date values are written in (Local, Utc or Unspecified), under the names the partials use.
-        public DateTimeKind DateTimeKind { get { return _list.DateTimeMetadataValueKind; } }
         public void SetLocalTimeMode(DateTimeKind kind) { _list.DateTimeMetadataValueKind = kind; }
         public void SetDateTimeKind(DateTimeKind kind) { _list.DateTimeMetadataValueKind = kind; }
         public void SetFieldValueDateTimeKind(DateTimeKind kind) { _list.DateTimeMetadataValueKind = kind; }

@@ -25,7 +25,6 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public string WebTitle { get { return _web.Title; } }
         /// <summary>The server's version family, which the remote updater's requests are shaped for.</summary>
         public SPVersionFamily SPServiceVersion { get { return _web.SPVersion; } }
-        internal SPWeb Web { get { return _web; } }
         /// <summary>Whether values a choice column or term set lacks are added (the task's fill-in setting); the lists
         /// this web opens take it.</summary>
         public FillInFieldAppendType ButtonSettings { get; private set; }
