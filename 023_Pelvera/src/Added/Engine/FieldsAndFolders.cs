@@ -61,7 +61,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
     }
 
     /// <summary>The destination list with the lookup settings the run gives it (TaskRunnerCore.6).</summary>
-    internal class SharePointList : Pelvera.SharePoint.Remoting.List
+    internal partial class SharePointList : Pelvera.SharePoint.Remoting.List
     {
         public object ButtonSettings { get; private set; }
         public string DateFormat { get; private set; }
