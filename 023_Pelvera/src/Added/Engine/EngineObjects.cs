@@ -1,7 +1,7 @@
 // Further objects of the engine's object model that its method bodies name: the answers its request handlers collect
 // (ListItemResult, DListItem, DListDocument: TaskRunnerCore.18), the user a login name resolves to (UserProperties:
-// TaskRunnerCore.15), the web whose root folder an action starts at (WebBase: .5), the folder contract of .4
-// (IRemoteFolder), and the field and object kinds .9/.12 and TaskRunner.Core tell apart. Missing from the first commit.
+// TaskRunnerCore.15), the web whose root folder an action starts at (WebBase: .5), the folder check of .4
+// (IRemoteFolder, which is Folder), and the field and object kinds .9/.12 and TaskRunner.Core tell apart. Missing from the first commit.
 using System;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
@@ -33,13 +33,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public Folder GetRootFolder() { return _rootFolder; }
     }
 
-    /// <summary>A destination folder as the document import (TaskRunnerCore.4) looks it up.</summary>
-    public interface IRemoteFolder : IDisposable
-    {
-        bool IsFolderAvailable();
-    }
-
-    public partial class Folder : IRemoteFolder
+    /// <summary>A destination folder as the document import (TaskRunnerCore.4) looks it up (IRemoteFolder: the project file aliases it to Folder).</summary>
+    public partial class Folder
     {
         public bool IsFolderAvailable() { return IsFolder(); }
     }

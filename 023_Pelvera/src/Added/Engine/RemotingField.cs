@@ -187,6 +187,13 @@ namespace Pelvera.SharePoint.Remoting
             return this.FirstOrDefault(f => string.Equals(f.InternalName, name, StringComparison.OrdinalIgnoreCase))
                 ?? this.FirstOrDefault(f => string.Equals(f.DisplayName, name, StringComparison.OrdinalIgnoreCase));
         }
+
+        public Pelvera.Dockit.AllList.Updating.ProcessManagement.Field GetFieldByInternalName(string internalName)
+        {
+            return this.FirstOrDefault(f => string.Equals(f.InternalName, internalName, StringComparison.OrdinalIgnoreCase));
+        }
+
+        public Pelvera.Dockit.AllList.Updating.ProcessManagement.Field GetFieldByName(string name) { return Load(name); }
     }
 
     /// <summary>The destination list as the engine's list cache reads it.</summary>

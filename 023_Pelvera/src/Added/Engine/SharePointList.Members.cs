@@ -78,7 +78,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
         public SPWeb ParentWeb { get { return _web ?? _source.ParentWeb; } }
         public SPWeb GetParentWeb() { return ParentWeb; }
-        public SPList ParentList { get { return _source; } }
+        /// <summary>The list itself, as the reference column is looked up in its fields (RemoteFields).</summary>
+        public SharePointList ParentList { get { return this; } }
+        public FieldCollection RemoteFields { get { return Fields; } }
         public SPList RemotingObject { get { return _source; } }
         public SharePointList DListWeb { get { return this; } }
         public string Url { get { return _source.WebUrl; } }
@@ -206,6 +208,12 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public Field GetFieldInfoByName(string name) { return Fields.Load(name); }
 
         public void Dispose() { _objectPath = null; }
+
+        /// <summary>The list's settings that decide which system values an update writes.</summary>
+        public static implicit operator SPListDetails(SharePointList list)
+        {
+            return list == null ? null : new SPListDetails { IsContentApprovalEnabled = list.IsContentApprovalEnabled };
+        }
 
         /// <summary>The destination's server version (its Version family as an int: 0 for 2007, 1 for 2010 …).</summary>
         internal class ListPlatform
