@@ -1,5 +1,5 @@
 // The remote list, folder and field as the list updater's engine (023 TaskRunnerCore.16) reads and sets them: the
-// list's base type and template, a folder's column value, a field's title. Missing from the first commit.
+// list's base type and template, an item by id, a folder's column value, a field's title. Missing from the first commit.
 using Microsoft.SharePoint.Client;
 
 namespace Pelvera.DocKIT.AllList.Updating
@@ -14,6 +14,15 @@ namespace Pelvera.DocKIT.AllList.Updating
         public ListTemplateType GetListTemplateType()
         {
             return (ListTemplateType)_list.BaseTemplate;
+        }
+
+        /// <summary>The list's item with the id (the engine's item handed to the remote model's setters).</summary>
+        public RemoteItem GetItemById(int id)
+        {
+            ListItem item = _list.GetItemById(id);
+            _context.Load(item);
+            _context.ExecuteQuery();
+            return new RemoteItem(this, item);
         }
     }
 

@@ -67,6 +67,15 @@ namespace Pelvera.DMS.AllList
     {
         public string Url { get; set; }
         public bool IsItem { get; set; }
+
+        /// <summary>The destination list's item the request answered with.</summary>
+        public Pelvera.Dockit.AllList.Updating.ListManagement.ListItem Item { get; set; }
+
+        /// <summary>The item as the engine processes it (TaskRunnerCore.18 hands it to ProcessListItem).</summary>
+        public static implicit operator Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(DListItem item)
+        {
+            return item != null ? item.Item : null;
+        }
     }
 
     /// <summary>A document a request handler ensured in the destination library.</summary>

@@ -56,6 +56,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             private readonly Pelvera.Dockit.AllList.Updating.ListManagement.ListItem _item;
             internal SharePointFolderItems(Pelvera.Dockit.AllList.Updating.ListManagement.ListItem item) { _item = item; }
             public void SetSpecificFieldValue(string internalName, object value) { _item.SetValue(internalName, value); }
+            internal void SetSpecificFieldValue(Pelvera.SharePoint.Remoting.Field field, object value) { _item.SetValue(field.InternalName, value); }
             public bool Update() { return _item.Update(); }
         }
     }

@@ -150,6 +150,26 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
         public void Dispose() { _folder = null; }
 
+        /// <summary>The folder as the remote object model's folder (TaskRunnerCore.16's folder setters take it).</summary>
+        public static implicit operator Pelvera.DocKIT.AllList.Updating.RemoteFolder(Folder folder)
+        {
+            if (folder == null)
+            {
+                return null;
+            }
+            return folder.OpenRemoteList().GetFolder(folder._serverRelativeUrl);
+        }
+
+        /// <summary>The list that holds the folder, opened in the remote object model.</summary>
+        internal Pelvera.DocKIT.AllList.Updating.RemoteList OpenRemoteList()
+        {
+            Csom.List list = Load().ListItemAllFields.ParentList;
+            Csom.Folder root = list.RootFolder;
+            _context.Load(root);
+            _context.ExecuteQuery();
+            return Pelvera.DocKIT.AllList.Updating.RemoteList.Open(_webUrl, root.ServerRelativeUrl, _context.Credentials);
+        }
+
         /// <summary>The web that holds the folder.</summary>
         public class FolderWeb
         {

@@ -74,6 +74,14 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
         public void SetButtonSettings(object settings) { _buttonSettings = settings; }
 
+        /// <summary>The destination server's version, as the metadata updater is made for it.</summary>
+        public SPVersion SPServiceVersion { get { return RequestManager.ServerVersion; } }
+
+        /// <summary>Signs the connection in to the web and reads its details before the web's services are called.</summary>
+        public void DownloadLocalProxy() { RequestManager.AuthenticateAndLoadDetails(_web.Url); }
+
+        public void Dispose() { _buttonSettings = null; }
+
         /// <summary>The list of the URL, or null when the web has none there.</summary>
         public SharePointList GetList(string url)
         {

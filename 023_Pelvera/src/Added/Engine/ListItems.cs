@@ -12,7 +12,7 @@ using Csom = Microsoft.SharePoint.Client;
 namespace Pelvera.Dockit.AllList.Updating.ListManagement
 {
     /// <summary>A list item of the destination list: its column values, staged and written back by Update.</summary>
-    public class ListItem
+    public class ListItem : Pelvera.Dockit.AllList.Updating.Model.ImportListItem
     {
         private Csom.ListItem _item;
         private Pelvera.DocKIT.AllList.Updating.RemoteFolder _remoteFolder;
@@ -44,6 +44,48 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
                 item._properties[pair.Key] = pair.Value;
             }
             return item;
+        }
+
+        /// <summary>The item as the remote object model's item (TaskRunnerCore.8's taxonomy setter takes it): the folder's own
+        /// item for a remote folder, else the list's item with this item's id.</summary>
+        public static implicit operator Pelvera.DocKIT.AllList.Updating.RemoteItem(ListItem item)
+        {
+            if (item == null)
+            {
+                return null;
+            }
+            if (item._remoteFolder != null)
+            {
+                return item._remoteFolder.GetFolderItem();
+            }
+            Csom.ListItem clientItem = item.ClientItem;
+            Csom.List list = clientItem.ParentList;
+            Csom.Folder root = list.RootFolder;
+            clientItem.Context.Load(root);
+            clientItem.Context.ExecuteQuery();
+            return Pelvera.DocKIT.AllList.Updating.RemoteList.Open(clientItem.Context.Url, root.ServerRelativeUrl, clientItem.Context.Credentials).GetItemById(clientItem.Id);
+        }
+
+        /// <summary>New for an item not yet in the list, Update for one that stands.</summary>
+        public Pelvera.Dockit.AllList.Updating.Model.TaskExecuteType TaskExecuteType
+        {
+            get { return IsExistingItem() ? Pelvera.Dockit.AllList.Updating.Model.TaskExecuteType.Update : Pelvera.Dockit.AllList.Updating.Model.TaskExecuteType.New; }
+        }
+
+        /// <summary>The user id of the item's last editor (0 when none is known).</summary>
+        public int ModifiedById
+        {
+            get
+            {
+                Csom.FieldUserValue editor = _properties["Editor"] as Csom.FieldUserValue;
+                return editor != null ? editor.LookupId : Convert.ToInt32(_properties["EditorId"] ?? 0);
+            }
+        }
+
+        /// <summary>Stages the column's value (a user column takes the user's id).</summary>
+        internal void AssignValue(Pelvera.SharePoint.Remoting.Field field, object value)
+        {
+            SetValue(field.InternalName, value);
         }
 
         /// <summary>Joins the item to the client library's item that holds it on the server and reads its values.</summary>

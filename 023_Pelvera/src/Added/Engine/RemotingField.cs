@@ -36,6 +36,20 @@ namespace Pelvera.SharePoint.Remoting
         public StringCollection Choices { get; private set; }
         public bool SelectedForImport { get; set; }
 
+        /// <summary>The remote object model's field this field was read from (null for a field made by the engine).</summary>
+        internal __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 _remote;
+
+        /// <summary>The field as the remote object model's field (the one it was read from).</summary>
+        public static implicit operator __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339(Field field)
+        {
+            return field != null ? field._remote : null;
+        }
+
+        public static implicit operator Field(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)
+        {
+            return (Pelvera.Dockit.AllList.Updating.ProcessManagement.Field)field;
+        }
+
         // Lookup/reference columns whose values the engine caches locally.
         public bool CacheLookupLocally { get; set; }
         public bool CacheReferenceLocally { get; set; }
@@ -270,6 +284,27 @@ namespace Pelvera.SharePoint.Remoting
                 _context = context;
             }
 
+            /// <summary>Creates the labels of the path (separated by '/') as terms below the parent term, each below the one
+            /// before; returns the last term created.</summary>
+            public Pelvera.Dockit.AllList.Updating.Model.TermDetails AddTermToClosedTermSet(string parentTermGuid, string parentTermLabel, string remainingLabels)
+            {
+                Microsoft.SharePoint.Client.Taxonomy.TermStore store = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore();
+                _context.Load(store);
+                _context.ExecuteQuery();
+                Microsoft.SharePoint.Client.Taxonomy.Term parent = store.GetTerm(new Guid(parentTermGuid));
+                string path = parentTermLabel;
+                Pelvera.Dockit.AllList.Updating.Model.TermDetails result = null;
+                foreach (string label in remainingLabels.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries))
+                {
+                    Guid id = Guid.NewGuid();
+                    parent = parent.CreateTerm(label.Trim(), store.DefaultLanguage, id);
+                    _context.ExecuteQuery();
+                    path = path + "/" + label.Trim();
+                    result = new Pelvera.Dockit.AllList.Updating.Model.TermDetails(label.Trim(), id.ToString(), path);
+                }
+                return result;
+            }
+
             /// <summary>The site's default keyword term store, loaded on first use.</summary>
             public TermStoreInfo DefaultKeywordTermStore
             {
@@ -300,6 +335,30 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
     /// <summary>The list field under the name TaskRunnerCore.2 gives it.</summary>
     internal class Field : Pelvera.SharePoint.Remoting.Field
     {
+        private System.Collections.Generic.List<string> _options;
+
+        /// <summary>True for a choice column (radio buttons, check boxes, or a fill-in text), whose options the reference
+        /// column is matched against.</summary>
+        public bool IsCreationRdoCbxTxt
+        {
+            get { return string.Equals(TypeAsString, "Choice", StringComparison.OrdinalIgnoreCase) || string.Equals(TypeAsString, "MultiChoice", StringComparison.OrdinalIgnoreCase); }
+        }
+
+        /// <summary>Reads the choice column's options for the run (the run's folder is where its lookups are cached).</summary>
+        public void ProcessOptionCXBXTV(string taskRunPath)
+        {
+            _options = new System.Collections.Generic.List<string>();
+            foreach (string choice in Choices)
+            {
+                _options.Add(choice);
+            }
+        }
+
+        /// <summary>True when the column's options were read and it has some.</summary>
+        public bool HasData()
+        {
+            return _options != null && _options.Count > 0;
+        }
     }
 }
 
@@ -316,6 +375,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 return null;
             }
             Field result = new Field();
+            result._remote = field;
             result.InternalName = field.GetInternalName();
             result.DisplayName = field.GetDisplayName();
             result.TypeAsString = field.GetFieldType();

@@ -26,6 +26,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             _requestManager = requestManager;
             Title = source.Title;
             SiteUrl = source.WebUrl;
+            Fields.Clear();
+            foreach (SPField field in source.Fields)
+            {
+                Fields.Add((__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339)field);
+            }
         }
 
         /// <summary>How the date values of the item at hand are written (local, UTC or as given).</summary>
@@ -139,14 +144,14 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         /// <summary>The item a request answered with (its server-relative URL).</summary>
         public Pelvera.DMS.AllList.DListItem EnsureItem(string serverRelativeUrl, string currentFolder, int contentCount)
         {
-            return new Pelvera.DMS.AllList.DListItem { Url = serverRelativeUrl, IsItem = contentCount == 0 };
+            return new Pelvera.DMS.AllList.DListItem { Url = serverRelativeUrl, IsItem = contentCount == 0, Item = new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(ItemAt(serverRelativeUrl)) };
         }
 
         public Pelvera.DMS.AllList.DListItem EnsureItemByUrl(string fileRef) { return EnsureItem(fileRef, null, 0); }
 
         public Pelvera.DMS.AllList.DListDocument EnsureDocument(string serverRelativeUrl, string currentFolder, bool isItem)
         {
-            return new Pelvera.DMS.AllList.DListDocument { Url = serverRelativeUrl, IsItem = isItem };
+            return new Pelvera.DMS.AllList.DListDocument { Url = serverRelativeUrl, IsItem = isItem, Item = new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(ItemAt(serverRelativeUrl)) };
         }
 
         public Folder EnsureFolder(string serverRelativeUrl, string currentFolder, bool create)
