@@ -125,6 +125,14 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             return new Folder(_context, _webUrl, _serverRelativeUrl + "/" + (relativePath ?? string.Empty).Trim('/'));
         }
 
+        /// <summary>A new list item in this folder (CreateNewListItem, TaskRunnerCore.5): Update adds it to the list.</summary>
+        public Pelvera.Dockit.AllList.Updating.ListManagement.ListItem GetFolderAt()
+        {
+            Csom.List list = Load().ListItemAllFields.ParentList;
+            Csom.ListItem item = list.AddItem(new Csom.ListItemCreationInformation { FolderUrl = _serverRelativeUrl });
+            return new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(item);
+        }
+
         /// <summary>The list item (file or folder) named in this folder, or null.</summary>
         public object GetListItem(string name, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType, Pelvera.SharePoint.Remoting.SPViewScope scope)
         {

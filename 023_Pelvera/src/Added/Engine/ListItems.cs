@@ -104,6 +104,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
         }
 
         protected virtual Csom.ListItem ClientItem { get { return _item; } }
+        internal Csom.ListItem GetClientItem() { return ClientItem; }
 
         public int ID { get { return ClientItem != null ? ClientItem.Id : Convert.ToInt32(_properties["ID"] ?? 0); } }
         /// <summary>The column values by internal name.</summary>

@@ -99,11 +99,17 @@ namespace Pelvera.SharePoint.Remoting
             return choice ?? value;
         }
 
-        /// <summary>A term of a closed term set: the label under the root term, or empty when the set does not hold it.</summary>
-        public string ResolveClosedTermSetTerm(string term)
+        /// <summary>A term of a closed term set (its label and id, from the stored value "label|id"), or null when the set
+        /// does not hold it.</summary>
+        public Pelvera.Dockit.AllList.Updating.Model.TermDetails ResolveClosedTermSetTerm(string term)
         {
             string compiled;
-            return _cachedValues.TryGetValue(term ?? string.Empty, out compiled) ? compiled : string.Empty;
+            if (!_cachedValues.TryGetValue(term ?? string.Empty, out compiled) || string.IsNullOrEmpty(compiled))
+            {
+                return null;
+            }
+            string[] parts = compiled.Split('|');
+            return new Pelvera.Dockit.AllList.Updating.Model.TermDetails(parts[0], parts.Length > 1 ? parts[1] : string.Empty, term);
         }
 
         /// <summary>Adds a known term (label → stored value) of this column.</summary>

@@ -214,6 +214,12 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
         public void Dispose() { _objectPath = null; }
 
+        /// <summary>The list as the remote object model's list (TaskRunnerCore.16 reads its base type and template).</summary>
+        public static implicit operator Pelvera.DocKIT.AllList.Updating.RemoteList(SharePointList list)
+        {
+            return list == null ? null : Pelvera.DocKIT.AllList.Updating.RemoteList.Open(list._source.WebUrl, list.RootFolderUrl(), list.RequestManager.Credentials);
+        }
+
         /// <summary>The list's settings that decide which system values an update writes.</summary>
         public static implicit operator SPListDetails(SharePointList list)
         {
@@ -230,6 +236,18 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
     internal static class SharePointListUserMembers
     {
+        /// <summary>Stages a column value on the item the run writes system users and content types to (TaskRunnerCore.13).</summary>
+        public static void AssignValue(this Pelvera.Dockit.AllList.Updating.Model.ImportListItem item, Field field, object value)
+        {
+            ((Pelvera.Dockit.AllList.Updating.ListManagement.ListItem)item).AssignValue(field, value);
+        }
+
+        /// <summary>Stages the value of the column of that internal name (the content type columns' mappings).</summary>
+        public static void AssignValue(this Pelvera.Dockit.AllList.Updating.Model.ImportListItem item, string internalName, object value)
+        {
+            ((Pelvera.Dockit.AllList.Updating.ListManagement.ListItem)item).SetValue(internalName, value);
+        }
+
         /// <summary>The user lookups of TaskRunnerCore.15, which hand the login name by ref.</summary>
         public static string GetUserID(this SharePointList list, string userName, UserIDQueryType queryType, ref string loginName)
         {
