@@ -81,8 +81,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public Dictionary<string, object> FieldValues { get { return ClientItem.FieldValues; } }
         public string ContentTypeName { get { return Convert.ToString(Value("ContentType")); } }
         public string ApprovalStatus { get { return Convert.ToString(Value("_ModerationStatus")); } }
-        public object CreatedBy { get { return Value("Author"); } }
-        public object ModifiedBy { get { return Value("Editor"); } }
+        public new object CreatedBy { get { return Value("Author"); } }
+        public new object ModifiedBy { get { return Value("Editor"); } }
 
         private object Value(string name)
         {

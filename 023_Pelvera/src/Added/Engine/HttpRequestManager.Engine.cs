@@ -24,6 +24,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             /// <summary>Ends the running enumeration of this request type: its handler has found what it looks for.</summary>
             public void PrepareFilter(RequestType requestType) => requestManager.CancelRequest(requestType);
 
+            /// <summary>Points the error log the connection writes its requests' failures to at the folder (the run's folder of the site).</summary>
+            public void SetLogFolder(string folderPath) => Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.ErrorLogPath = folderPath;
+
             public void SetCsomApiOption(bool useCsomApi) => requestManager.UseCsomApi = useCsomApi;
 
             public void SetCookieContainer(CookieContainer cookieContainer) => requestManager.CookieContainer = cookieContainer;

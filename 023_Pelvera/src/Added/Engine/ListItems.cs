@@ -82,6 +82,22 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             }
         }
 
+        // The item's own values as TaskRunnerCore.9 (GatherDestinationListItemInformation) reads them.
+        public bool IsDocumentList { get { return ClientItem != null && ClientItem.ParentList.BaseType == Csom.BaseType.DocumentLibrary; } }
+        public DateTime CreatedDateTime { get { return Convert.ToDateTime(_properties["Created"] ?? DateTime.MinValue); } }
+        public DateTime LastModifiedDateTime { get { return Convert.ToDateTime(_properties["Modified"] ?? DateTime.MinValue); } }
+        public string LeafRefName { get { return Convert.ToString(_properties["FileLeafRef"]); } }
+        public string ContentType { get { return Convert.ToString(_properties["ContentType"]); } }
+        public string ContentApprovalStatus { get { return Convert.ToString(_properties["_ModerationStatus"]); } }
+        public string CreatedBy { get { return UserName("Author"); } }
+        public string ModifiedBy { get { return UserName("Editor"); } }
+
+        private string UserName(string internalName)
+        {
+            Csom.FieldUserValue user = _properties[internalName] as Csom.FieldUserValue;
+            return user != null ? user.LookupValue : Convert.ToString(_properties[internalName]);
+        }
+
         /// <summary>Stages the column's value (a user column takes the user's id).</summary>
         internal void AssignValue(Pelvera.SharePoint.Remoting.Field field, object value)
         {

@@ -10,7 +10,7 @@ using System.Linq;
 namespace Pelvera.SharePoint.Remoting
 {
     /// <summary>A column of the destination list as the update engine reads and sets it.</summary>
-    internal class Field
+    internal partial class Field
     {
         public Field()
         {

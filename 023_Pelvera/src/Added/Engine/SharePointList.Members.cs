@@ -29,7 +29,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             Fields.Clear();
             foreach (SPField field in source.Fields)
             {
-                Fields.Add((__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339)field);
+                Field engineField = (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339)field;
+                engineField.ListInfo = this;
+                Fields.Add(engineField);
             }
         }
 
