@@ -42,6 +42,25 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         {
             public string GetUrl() => web.Url;
             public string GetSiteUrl() => web.Url;
+
+            /// <summary>The site user's id for the login name (the user is added to the site's users when missing, TaskRunnerCore.16);
+            /// the unset id (ListManagement.i.kp) when no such user can be resolved.</summary>
+            public string SetNullUsersfinUserCollection(string loginName, UserIDQueryType queryType, ref string resolvedLoginName)
+            {
+                try
+                {
+                    Microsoft.SharePoint.Client.ClientContext context = web.ClientContext;
+                    Microsoft.SharePoint.Client.User user = context.Web.EnsureUser(loginName.Trim());
+                    context.Load(user);
+                    context.ExecuteQuery();
+                    resolvedLoginName = user.LoginName;
+                    return System.Convert.ToString(user.Id);
+                }
+                catch (System.Exception)
+                {
+                    return Pelvera.Dockit.AllList.Updating.ListManagement.i.kp();
+                }
+            }
         }
 
         extension(HttpRequestManager requestManager)
