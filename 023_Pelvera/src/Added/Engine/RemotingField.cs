@@ -66,8 +66,8 @@ namespace Pelvera.SharePoint.Remoting
 
         /// <summary>The list this field belongs to.</summary>
         public List ListInfo { get; set; }
-        /// <summary>The URL of the site that holds the list.</summary>
-        public string Site { get { return ListInfo != null ? ListInfo.SiteUrl : string.Empty; } }
+        /// <summary>The site that holds the list, through which the column reaches the site's term store.</summary>
+        public ListWeb.TargetSite Site { get { return ListInfo != null && ListInfo.Web != null ? ListInfo.Web.TargetDetails.TempSite : null; } }
 
         public bool IsCachingRequired()
         {
@@ -86,6 +86,14 @@ namespace Pelvera.SharePoint.Remoting
         public bool AllowsUnAvailableMetadataTermsUpdation()
         {
             return AllowFillIn;
+        }
+
+        /// <summary>The value in the form the column stores it (TaskRunnerCore_2's folder values); returns the error, empty when it converts.</summary>
+        public string CompileMetadataValue(string value, ref string compiledValue, ref string columnName, bool isFolder)
+        {
+            columnName = InternalName;
+            string typeName = TypeAsString;
+            return ConvertToNativeStoreFormat(value, ref compiledValue, ref typeName, isFolder);
         }
 
         /// <summary>The value as the column stores it: a choice is matched case-blind to the column's choice.</summary>
@@ -311,6 +319,9 @@ namespace Pelvera.SharePoint.Remoting
                 return result;
             }
 
+            /// <summary>Drops the loaded term store and the terms saved in it, so that the next use reads them again.</summary>
+            public void RefreshCache() { _store = null; }
+
             /// <summary>The site's default keyword term store, loaded on first use.</summary>
             public TermStoreInfo DefaultKeywordTermStore
             {
@@ -321,7 +332,7 @@ namespace Pelvera.SharePoint.Remoting
                         Microsoft.SharePoint.Client.Taxonomy.TermStore store = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore();
                         _context.Load(store);
                         _context.ExecuteQuery();
-                        _store = new TermStoreInfo { Guid = store.Id, Name = store.Name };
+                        _store = new TermStoreInfo(_context) { Guid = store.Id, Name = store.Name };
                     }
                     return _store;
                 }
@@ -330,8 +341,67 @@ namespace Pelvera.SharePoint.Remoting
 
         internal class TermStoreInfo
         {
+            private readonly Microsoft.SharePoint.Client.ClientContext _context;
+            private readonly Dictionary<string, Pelvera.Dockit.AllList.Updating.Model.TermDetails> _saved = new Dictionary<string, Pelvera.Dockit.AllList.Updating.Model.TermDetails>(StringComparer.OrdinalIgnoreCase);
+
+            internal TermStoreInfo(Microsoft.SharePoint.Client.ClientContext context) { _context = context; }
+
             public Guid Guid { get; set; }
             public string Name { get; set; }
+
+            private Microsoft.SharePoint.Client.Taxonomy.TermSet Keywords()
+            {
+                return Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore().KeywordsTermSet;
+            }
+
+            /// <summary>The keyword with that label (a term saved before, or one of the store's keyword set), or null.</summary>
+            public Pelvera.Dockit.AllList.Updating.Model.TermDetails GetTermByLabel(int lcid, string label, Guid termStoreId)
+            {
+                Pelvera.Dockit.AllList.Updating.Model.TermDetails saved;
+                if (_saved.TryGetValue(label, out saved))
+                {
+                    return saved;
+                }
+                Microsoft.SharePoint.Client.Taxonomy.LabelMatchInformation match = new Microsoft.SharePoint.Client.Taxonomy.LabelMatchInformation(_context)
+                {
+                    TermLabel = label,
+                    Lcid = lcid,
+                    StringMatchOption = Microsoft.SharePoint.Client.Taxonomy.StringMatchOption.ExactMatch
+                };
+                Microsoft.SharePoint.Client.Taxonomy.TermCollection terms = Keywords().GetTerms(match);
+                _context.Load(terms);
+                _context.ExecuteQuery();
+                foreach (Microsoft.SharePoint.Client.Taxonomy.Term term in terms)
+                {
+                    return new Pelvera.Dockit.AllList.Updating.Model.TermDetails(term.Name, term.Id.ToString(), term.PathOfTerm);
+                }
+                return null;
+            }
+
+            /// <summary>Adds the label to the store's keywords; null when the keyword set takes no new term.</summary>
+            public Pelvera.Dockit.AllList.Updating.Model.TermDetails AddTermAndResolve(string label)
+            {
+                try
+                {
+                    Microsoft.SharePoint.Client.Taxonomy.TermStore store = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore();
+                    _context.Load(store);
+                    _context.ExecuteQuery();
+                    Guid id = Guid.NewGuid();
+                    store.KeywordsTermSet.CreateTerm(label, store.DefaultLanguage, id);
+                    _context.ExecuteQuery();
+                    return new Pelvera.Dockit.AllList.Updating.Model.TermDetails(label, id.ToString(), label);
+                }
+                catch (Microsoft.SharePoint.Client.ServerException)
+                {
+                    return null;
+                }
+            }
+
+            /// <summary>Keeps a resolved term, so that the label resolves without a request next time.</summary>
+            public void SaveTerm(Pelvera.Dockit.AllList.Updating.Model.TermDetails term)
+            {
+                _saved[term.Label] = term;
+            }
         }
     }
 }

@@ -26,6 +26,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             _requestManager = requestManager;
             Title = source.Title;
             SiteUrl = source.WebUrl;
+            Web = new Pelvera.SharePoint.Remoting.ListWeb(source.ClientContext);
             Fields.Clear();
             foreach (SPField field in source.Fields)
             {
