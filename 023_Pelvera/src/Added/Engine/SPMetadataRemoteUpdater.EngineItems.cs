@@ -1,8 +1,8 @@
-// What the list updater engine (TaskRunnerCore.5/.11, TaskRunner.Sharepoint.Core) asks of part 018's metadata updater
+// What the list updater engine (TaskRunnerCore.5/.10/.11, TaskRunner.Sharepoint.Core) asks of part 018's metadata updater
 // for its own list item (ListManagement.ListItem, over the client library): the item's values are written through the
 // item (with or without a new version), its system values (dates, users, approval) through the updater's
-// UpdateSystemMetadata by the item's URL, and an attachment is removed through the client library. Missing from the
-// first commit.
+// UpdateSystemMetadata by the item's URL, and its attachments are added and removed through the client library.
+// Missing from the first commit.
 using Pelvera.XPlica.Exporting.SOM;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 using EngineItem = Pelvera.Dockit.AllList.Updating.ListManagement.ListItem;
@@ -53,6 +53,22 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 details.SuppressVersion = suppressVersion;
                 updater.UpdateSystemMetadata(item.BaseUrl(), details);
                 return true;
+            }
+
+            /// <summary>Attaches the file's content to the item; returns the error, empty when it is attached.</summary>
+            public string AddAttachment(EngineItem item, string fileName, byte[] content)
+            {
+                try
+                {
+                    Csom.ListItem clientItem = item.GetClientItem();
+                    clientItem.AttachmentFiles.Add(new Csom.AttachmentCreationInformation { FileName = fileName, ContentStream = new System.IO.MemoryStream(content) });
+                    clientItem.Context.ExecuteQuery();
+                    return string.Empty;
+                }
+                catch (System.Exception ex)
+                {
+                    return ex.Message;
+                }
             }
 
             /// <summary>Removes the named attachment of the item; returns the error, empty when it is removed.</summary>
