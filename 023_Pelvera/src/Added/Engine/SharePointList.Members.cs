@@ -44,8 +44,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public void SetDateTimeKind(DateTimeKind kind) { SetFieldValueDateTimeKind(kind); }
         public void Reset(DateTimeKind kind) { SetFieldValueDateTimeKind(kind); }
 
-        /// <summary>The offset of the web's time zone from the server's, in minutes (the list keeps it as TimeZone).</summary>
-        public int UserHourOffset { get { return _source.TimeZone; } }
+        /// <summary>The run's user's offset from UTC, in minutes: the engine takes it off local times to write UTC ones.</summary>
+        public int UserHourOffset { get { return (int)TimeZoneInfo.Local.GetUtcOffset(DateTime.Now).TotalMinutes; } }
 
         public Guid ListID { get { return _source.ID; } }
         public string GetName() { return _source.Title; }
@@ -54,8 +54,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public bool IsContentApprovalEnabled { get { return _source.EnableModeration; } }
         public bool IsModerationEnabled() { return _source.EnableModeration; }
         public bool EnableModerationStatus() { return _source.EnableModeration; }
-        /// <summary>An item needs approval when the list asks for it and drafts are hidden from readers.</summary>
-        public bool IsModerationRequired() { return _source.DraftVersionVisibility != DraftVisibilityType.Reader; }
+        /// <summary>The list's drafts are kept for approvers only, which needs content approval.</summary>
+        public bool IsModerationRequired() { return _source.DraftVersionVisibility == DraftVisibilityType.Approver; }
         public bool IsAttachmentEnabled() { return _source.EnableAttachments; }
 
         /// <summary>The list as a remote object: a file library or a list.</summary>
