@@ -50,7 +50,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public Guid ListID { get { return _source.ID; } }
         public string GetName() { return _source.Title; }
         public int GetVersion() { return _source.Version; }
-        public bool IsChecked { get { return _source.RequireCheckOut; } }
+        /// <summary>The list holds new items for approval (their default status is then Pending, TaskRunnerCore.9).</summary>
+        public bool IsChecked { get { return _source.EnableModeration; } }
         public bool IsContentApprovalEnabled { get { return _source.EnableModeration; } }
         public bool IsModerationEnabled() { return _source.EnableModeration; }
         public bool EnableModerationStatus() { return _source.EnableModeration; }
@@ -135,26 +136,39 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             objectType = _objectPath.Length > 0 ? RemoteObjectType.Folder : RemoteObjectType.RootFolder;
         }
 
+        /// <summary>The list item of the file, or else of the folder, at the server-relative URL.</summary>
         private Csom.ListItem ItemAt(string serverRelativeUrl)
         {
-            Csom.File file = _source.ClientContext.Web.GetFileByServerRelativeUrl(serverRelativeUrl);
-            Csom.ListItem item = file.ListItemAllFields;
-            _source.ClientContext.Load(item);
-            _source.ClientContext.ExecuteQuery();
-            return item;
+            Csom.ClientContext context = _source.ClientContext;
+            try
+            {
+                Csom.ListItem item = context.Web.GetFileByServerRelativeUrl(serverRelativeUrl).ListItemAllFields;
+                context.Load(item);
+                context.ExecuteQuery();
+                return item;
+            }
+            catch (Csom.ServerException)
+            {
+                Csom.ListItem item = context.Web.GetFolderByServerRelativeUrl(serverRelativeUrl).ListItemAllFields;
+                context.Load(item);
+                context.ExecuteQuery();
+                return item;
+            }
         }
 
-        /// <summary>The item a request answered with (its server-relative URL).</summary>
+        /// <summary>The item a request answered with (its server-relative URL); IsItem is false for a folder.</summary>
         public Pelvera.DMS.AllList.DListItem EnsureItem(string serverRelativeUrl, string currentFolder, int contentCount)
         {
-            return new Pelvera.DMS.AllList.DListItem { Url = serverRelativeUrl, IsItem = contentCount == 0, Item = new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(ItemAt(serverRelativeUrl)) };
+            Pelvera.Dockit.AllList.Updating.ListManagement.ListItem item = new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(ItemAt(serverRelativeUrl));
+            return new Pelvera.DMS.AllList.DListItem { Url = serverRelativeUrl, IsItem = item.IsItem(), Item = item };
         }
 
         public Pelvera.DMS.AllList.DListItem EnsureItemByUrl(string fileRef) { return EnsureItem(fileRef, null, 0); }
 
         public Pelvera.DMS.AllList.DListDocument EnsureDocument(string serverRelativeUrl, string currentFolder, bool isItem)
         {
-            return new Pelvera.DMS.AllList.DListDocument { Url = serverRelativeUrl, IsItem = isItem, Item = new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(ItemAt(serverRelativeUrl)) };
+            Pelvera.Dockit.AllList.Updating.ListManagement.ListItem item = new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(ItemAt(serverRelativeUrl));
+            return new Pelvera.DMS.AllList.DListDocument { Url = serverRelativeUrl, IsItem = isItem && item.IsItem(), Item = item };
         }
 
         public Folder EnsureFolder(string serverRelativeUrl, string currentFolder, bool create)
