@@ -96,6 +96,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             SharePointList result = new SharePointList();
             result.Attach(list, _web, RequestManager);
             result.SetButtonSettings(_buttonSettings);
+            // A URL below the list's root names the folder the run starts at (the list's FolderPath).
+            RemoteObjectType objectType = RemoteObjectType.List;
+            result.EnsureAndSetObjectPath(url, ref objectType);
             return result;
         }
 

@@ -59,8 +59,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public bool IsModerationRequired() { return _source.DraftVersionVisibility == DraftVisibilityType.Approver; }
         public bool IsAttachmentEnabled() { return _source.EnableAttachments; }
 
-        /// <summary>The list as a remote object: a file library or a list.</summary>
-        public RemoteObjectType Type { get { return _source.BaseType == 1 ? RemoteObjectType.Folder : RemoteObjectType.List; } }
+        /// <summary>The list as a remote object (the run's destination is a list, never a file).</summary>
+        public RemoteObjectType Type { get { return RemoteObjectType.List; } }
 
         /// <summary>The list's root folder, server relative.</summary>
         public string ListRelativeUrl { get { return RootFolderUrl(); } }
