@@ -63,6 +63,12 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             }
         }
 
+        extension(UserIDQueryType)
+        {
+            /// <summary>The login-name query under the spelling TaskRunnerCore.16 gives it.</summary>
+            public static UserIDQueryType loginName => UserIDQueryType.LoginName;
+        }
+
         extension(HttpRequestManager requestManager)
         {
             public Microsoft.SharePoint.Client.ClientContext GetClientContext(string url) => requestManager.CreateClientContext(url);
