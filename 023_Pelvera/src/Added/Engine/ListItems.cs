@@ -46,6 +46,64 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             return item;
         }
 
+        /// <summary>The item as the remote object model's item (TaskRunnerCore.8's taxonomy setter takes it): the folder's own
+        /// item for a remote folder, else the list's item with this item's id.</summary>
+        public static implicit operator Pelvera.DocKIT.AllList.Updating.RemoteItem(ListItem item)
+        {
+            if (item == null)
+            {
+                return null;
+            }
+            if (item._remoteFolder != null)
+            {
+                return item._remoteFolder.GetFolderItem();
+            }
+            Csom.ListItem clientItem = item.ClientItem;
+            Csom.List list = clientItem.ParentList;
+            Csom.Folder root = list.RootFolder;
+            clientItem.Context.Load(root);
+            clientItem.Context.ExecuteQuery();
+            return Pelvera.DocKIT.AllList.Updating.RemoteList.Open(clientItem.Context.Url, root.ServerRelativeUrl, clientItem.Context.Credentials).GetItemById(clientItem.Id);
+        }
+
+        /// <summary>New for an item not yet in the list, Update for one that stands.</summary>
+        public Pelvera.Dockit.AllList.Updating.Model.TaskExecuteType TaskExecuteType
+        {
+            get { return IsExistingItem() ? Pelvera.Dockit.AllList.Updating.Model.TaskExecuteType.Update : Pelvera.Dockit.AllList.Updating.Model.TaskExecuteType.New; }
+        }
+
+        /// <summary>The user id of the item's last editor (0 when none is known).</summary>
+        public int ModifiedById
+        {
+            get
+            {
+                Csom.FieldUserValue editor = _properties["Editor"] as Csom.FieldUserValue;
+                return editor != null ? editor.LookupId : Convert.ToInt32(_properties["EditorId"] ?? 0);
+            }
+        }
+
+        // The item's own values as TaskRunnerCore.9 (GatherDestinationListItemInformation) reads them.
+        public bool IsDocumentList { get { return ClientItem != null && ClientItem.ParentList.BaseType == Csom.BaseType.DocumentLibrary; } }
+        public DateTime CreatedDateTime { get { return Convert.ToDateTime(_properties["Created"] ?? DateTime.MinValue); } }
+        public DateTime LastModifiedDateTime { get { return Convert.ToDateTime(_properties["Modified"] ?? DateTime.MinValue); } }
+        public string LeafRefName { get { return Convert.ToString(_properties["FileLeafRef"]); } }
+        public string ContentType { get { return Convert.ToString(_properties["ContentType"]); } }
+        public string ContentApprovalStatus { get { return Convert.ToString(_properties["_ModerationStatus"]); } }
+        public string CreatedBy { get { return UserName("Author"); } }
+        public string ModifiedBy { get { return UserName("Editor"); } }
+
+        private string UserName(string internalName)
+        {
+            Csom.FieldUserValue user = _properties[internalName] as Csom.FieldUserValue;
+            return user != null ? user.LookupValue : Convert.ToString(_properties[internalName]);
+        }
+
+        /// <summary>Stages the column's value (a user column takes the user's id).</summary>
+        internal void AssignValue(Pelvera.SharePoint.Remoting.Field field, object value)
+        {
+            SetValue(field.InternalName, value);
+        }
+
         /// <summary>Joins the item to the client library's item that holds it on the server and reads its values.</summary>
         public void Attach(Csom.ListItem item)
         {
@@ -62,6 +120,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
         }
 
         protected virtual Csom.ListItem ClientItem { get { return _item; } }
+        internal Csom.ListItem GetClientItem() { return ClientItem; }
 
         public int ID { get { return ClientItem != null ? ClientItem.Id : Convert.ToInt32(_properties["ID"] ?? 0); } }
         /// <summary>The column values by internal name.</summary>

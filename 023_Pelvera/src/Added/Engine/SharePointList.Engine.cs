@@ -41,6 +41,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         private Csom.List _csomList;
 
         /// <summary>The list's client context: the one the list was read with, else one the connection opens on its web.</summary>
+        internal Csom.ClientContext ClientContext { get { return Context; } }
+
         private Csom.ClientContext Context
         {
             get { return _context ?? (_context = _list.ClientContext ?? _list.RequestManager.CreateClientContext(SiteUrl)); }
