@@ -372,6 +372,30 @@ namespace Pelvera.XPlica.Exporting.SOM
             return Fetcher14().GetTermsByLabel(listGuid, fieldName, label, true, count);
         }
 
+        /// <summary>The terms of the term store whose label is the label, in the language (023's engine: a keyword column's
+        /// terms by label, TaskRunnerCore.8), read through the client library on the connection's web.</summary>
+        public XPlicaListManagement14.TermDetails[] GetTermsByLabel(Guid termStoreId, int lcid, string label, int count)
+        {
+            ClientContext context = _requestManager.CreateClientContext(_webUrl);
+            Microsoft.SharePoint.Client.Taxonomy.TermStore store = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(context).TermStores.GetById(termStoreId);
+            List<XPlicaListManagement14.TermDetails> found = new List<XPlicaListManagement14.TermDetails>();
+            foreach (Microsoft.SharePoint.Client.Taxonomy.TermGroup group in store.Groups)
+            {
+                foreach (Microsoft.SharePoint.Client.Taxonomy.TermSet termSet in group.TermSets)
+                {
+                    Microsoft.SharePoint.Client.Taxonomy.LabelMatchInformation match = new Microsoft.SharePoint.Client.Taxonomy.LabelMatchInformation(context) { TermLabel = label, Lcid = lcid, ResultCollectionSize = count };
+                    foreach (Microsoft.SharePoint.Client.Taxonomy.Term term in termSet.GetTerms(match))
+                    {
+                        if (found.Count < count)
+                        {
+                            found.Add(new XPlicaListManagement14.TermDetails { TermGUID = term.Id.ToString(), TermLabel = term.Name, TermPath = term.PathOfTerm });
+                        }
+                    }
+                }
+            }
+            return found.ToArray();
+        }
+
         /// <summary>Creates the terms of the hierarchy below the parent term of the list's column (2010 service).</summary>
         public XPlicaListManagement14.TermDetails AddTerms(Guid listGuid, string fieldName, Guid parentId, string termsHierarchy)
         {

@@ -129,7 +129,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     // This flag marks the item for the BDC save path in UpdateMetadataValues. It
                     // is reset for each item by the callers.
                     _doesItemContainsBDCField = true;
-                    errorMesasage = SetMetadataValueForBDC(item, field, metadataValue, out compiledMetadataValue);
+                    errorMesasage = SetMetadataValueForBDC(item, (BdcResolveManagement.SPField)field, metadataValue, out compiledMetadataValue);
                 }
 
                     else if ((field.GetSPType() == XPlicaListFieldTypes.TaxonomyFieldTypeMulti) || (field.GetSPType() == XPlicaListFieldTypes.TaxonomyFieldType))
@@ -240,7 +240,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 {
                     try
                     {
-                        field = _listCache.ExternalSourceAssociatedFields[column];
+                        field = (Field)_listCache.ExternalSourceAssociatedFields[column];
                         // System, structural and already-processed fields are never written. So
                         // are reference columns that must be kept, and, for portal tasks, columns
                         // outside the metadata set.
@@ -523,7 +523,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 {
                     try
                     {
-                        field = _listCache.ExternalSourceAssociatedFields[column];
+                        field = (Field)_listCache.ExternalSourceAssociatedFields[column];
                         if (field == null || string.Compare(XPlicaListFieldNames.RecurrenceData, field.SPDisplayName, true, CultureInfo.InvariantCulture) == 0
                             || string.Compare(XPlicaListFieldNames.RowOrdinal, field.GetTargetFieldName(), true, CultureInfo.InvariantCulture) == 0
                             || string.Compare(XPlicaListFieldNames.Attachments, field.GetTargetFieldName(), true, CultureInfo.InvariantCulture) == 0

@@ -71,7 +71,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     {
 
                         rwField = null;
-                        rwField = _listCache.ExternalSourceAssociatedFields[metaDataCol];
+                        rwField = (Field)_listCache.ExternalSourceAssociatedFields[metaDataCol];
 
                         // Columns that hold system-managed values such as name, path, dates,
                         // version, id, GUID and attachments are never filled from a function here.

@@ -31,7 +31,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
     public partial class TaskRunnerCore : TaskRunnerBase, ITaskRunner
     {
-        private void UpdateSystemData(SPFolder folder)
+        private void UpdateSystemData(Folder folder)
         {
             try
             {

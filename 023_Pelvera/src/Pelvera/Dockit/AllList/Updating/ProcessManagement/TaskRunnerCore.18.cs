@@ -629,7 +629,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement {
                                 currentFolder = this._runnerCore._destinationList.EnsureFolder(requestResult.ServerRelativeUrl, requestResult.CurrentFolder, true);
                                 // The third argument is false for every sub-folder reached through
                                 // this handler.
-                                this._runnerCore.ProcessFolder(this._runnerCore._action, currentFolder, false, this._doAction);
+                                this._runnerCore.ProcessFolder(this._runnerCore._action, (Folder)currentFolder, false, this._doAction);
                             }
                         }
                         catch(Exception exp) {

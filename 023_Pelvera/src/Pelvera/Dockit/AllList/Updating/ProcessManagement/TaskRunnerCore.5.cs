@@ -127,7 +127,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 // Reset before the lookup. If GetListItem finds nothing and leaves the type
                 // unchanged, None shows that no item matched.
                 objectTypeHolder = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.None;
-                string strFolderView = PrepareCAMLQuery(_referenceField, _referenceValue);
+                string strFolderView = PrepareCAMLQuery((Field)_referenceField, _referenceValue);
 
                 // Get list item which matches the query.
                 RemoteObjectHolder = folderHolder.GetListItem(strFolderView, ref objectTypeHolder, Pelvera.SharePoint.Remoting.SPViewScope.Default);

@@ -398,7 +398,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         /// Copies the file details of a destination item into per-item fields. Errors are logged
         /// and swallowed, so callers always get control back.
         /// </summary>
-        private void GatherDestinationListItemInformation(SPListItem item)
+        private void GatherDestinationListItemInformation(AllListManager.ListItem item)
         {
             // Every field is reset before the try, so an item from a non-document list, or a
             // failure part way through, leaves defaults instead of the previous item's values.

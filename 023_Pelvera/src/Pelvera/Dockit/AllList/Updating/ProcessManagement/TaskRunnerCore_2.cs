@@ -721,7 +721,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 //added BDC column support
                 if (field.FieldType == i.nz())
                 {
-                    errMessage = this.SetMetadataValueForBDC(folder, field, metadataValue, out compiledMetadataValue);
+                    errMessage = this.SetMetadataValueForBDC(folder, (BdcResolveManagement.SPField)field, metadataValue, out compiledMetadataValue);
                 }
                 //added taxonomy support
                 else if ((field.FieldType == i.oa())
