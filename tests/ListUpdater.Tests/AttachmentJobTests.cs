@@ -44,7 +44,7 @@ namespace ListUpdater.Tests
                 Assert.Equal("Closed", UpdateRunnerJobTests.StatusOf(1));
                 Assert.Equal(new[] { "page1.txt", "page2.txt", "report.txt" }, AttachmentsOf(1));
 
-                TaskSettings task = TaskSettings.CreateInstance("UpdateContacts", ListManagement.AllListUpdatingBatchMode);
+                TaskSettings task = TaskSettings.CreateInstance("UpdateContacts", ListManagement.LibraryTaskTypeName);
                 System.IO.File.WriteAllText(task.BatchOptions.BatchFileName, "CSV_ID,Files\r\n1,report.txt;page2.txt\r\n");
                 task.Metadata.ItemAction = ItemActionOptions.DeleteAttachments;
                 Assert.True(task.Save(true));

@@ -39,7 +39,7 @@ namespace ListUpdater.Tests
                 Assert.Equal("/sites/updater/Lists/Contacts/Archive/" + delta.Id + "_.000", (string)delta["FileRef"]);
 
                 // The delete action removes the item and the folder that the rows name.
-                TaskSettings task = TaskSettings.CreateInstance("UpdateContacts", ListManagement.AllListUpdatingBatchMode);
+                TaskSettings task = TaskSettings.CreateInstance("UpdateContacts", ListManagement.LibraryTaskTypeName);
                 System.IO.File.WriteAllText(task.BatchOptions.BatchFileName, "CSV_ID,Status\r\n1,\r\nArchive,\r\n");
                 task.Metadata.ItemAction = ItemActionOptions.Delete;
                 Assert.True(task.Save(true));

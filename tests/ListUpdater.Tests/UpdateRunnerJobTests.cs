@@ -49,13 +49,17 @@ namespace ListUpdater.Tests
 
             string batchFile = Path.Combine(root.Path, "batch.csv");
             System.IO.File.WriteAllText(batchFile, batchCsv);
-            TaskSettings task = TaskSettings.CreateInstance("", ListManagement.AllListUpdatingBatchMode);
+            // As the library wizard saves it: its task type, the lookup file as the batch file, CSV_ID as the
+            // reference column, "update" as the options page names it.
+            TaskSettings task = TaskSettings.CreateInstance("", ListManagement.LibraryTaskTypeName);
             task.TaskName = TaskName;
             task.DestinationSite.URL = SiteUrl;
             task.DestinationSite.TargetLibraryUrl = "Lists/Contacts";
             task.BatchOptions.BatchFileName = batchFile;
             task.Lookup.MetadataFile = batchFile;
-            task.Metadata.ItemAction = ItemActionOptions.Update;
+            task.Metadata.ReferenceOption = true;
+            task.Metadata.ReferenceColumn = "CSV_ID";
+            task.Metadata.ItemAction = ItemActionOptions.UpdateWithTracking;
             task.Paginate = true;
             if (configure != null)
                 configure(task);
@@ -75,7 +79,7 @@ namespace ListUpdater.Tests
 
         internal static RunTaskResult Run(DataRoot root)
         {
-            var runner = new Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerCore(TaskName, ListManagement.AllListUpdatingBatchMode, null, SPAuthenticationMode.Windows, null);
+            var runner = new Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerCore(TaskName, ListManagement.LibraryTaskTypeName, null, SPAuthenticationMode.Windows, null);
             Assert.True(runner.CreateTaskActivityPersistance(root.Path));
             try
             {
@@ -115,7 +119,7 @@ namespace ListUpdater.Tests
                 Assert.Equal("Closed", StatusOf(1));
                 Assert.Equal("New", StatusOf(3));
 
-                TaskSettings task = TaskSettings.CreateInstance(TaskName, ListManagement.AllListUpdatingBatchMode);
+                TaskSettings task = TaskSettings.CreateInstance(TaskName, ListManagement.LibraryTaskTypeName);
                 DataTable results = new DataTable();
                 results.ReadXml(task.GetResultSettingsPath());
                 Assert.Equal(2, results.Rows.Count);

@@ -9,7 +9,7 @@ Imports Pelvera.Windows.Application.Logging
 
 ''' <summary>
 ''' The runner program (002) running a saved list-updater task behind its licence check: Startup loads the
-''' task's settings and opens MigrationProgressForm, whose list runner (UpdateRunner) updates the items of a
+''' task's settings and opens MigrationProgressForm, whose list runner (023's engine TaskRunnerCore) updates the items of a
 ''' list on the SharePoint stand-in from the task's CSV file.
 ''' </summary>
 Public Class ListUpdaterRunTests
@@ -74,14 +74,16 @@ Public Class ListUpdaterRunTests
         End Using
         Dim batchFile As String = Path.Combine(_root, "batch.csv")
         IO.File.WriteAllText(batchFile, "CSV_ID,Status" & vbCrLf & "2,Closed" & vbCrLf & "1,Done" & vbCrLf)
-        ' ListManagement.AllListUpdatingBatchMode: VB sees the class twice, under both casings of its namespace.
-        Dim task As TaskSettings = TaskSettings.CreateInstance("", "AllListUpdatingBatchMode")
+        ' ListManagement.LibraryTaskTypeName, as the library wizard saves it: VB sees the class twice, under both casings of its namespace.
+        Dim task As TaskSettings = TaskSettings.CreateInstance("", "LibraryTaskTypeName")
         task.TaskName = TaskName
         task.DestinationSite.URL = SiteUrl
         task.DestinationSite.TargetLibraryUrl = "Lists/Contacts"
         task.BatchOptions.BatchFileName = batchFile
         task.Lookup.MetadataFile = batchFile
-        task.Metadata.ItemAction = ItemActionOptions.Update
+        task.Metadata.ReferenceOption = True
+        task.Metadata.ReferenceColumn = "CSV_ID"
+        task.Metadata.ItemAction = ItemActionOptions.UpdateWithTracking
         Assert.True(task.Save(True))
 
         ' What Startup.Main does once its licence check has passed and the user is signed in.

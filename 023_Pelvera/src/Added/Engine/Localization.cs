@@ -2,7 +2,8 @@
 // names; New_Folder is the batch file column the UpdateRunner reads, BatchFileFields.New_Folder), and StringResources,
 // Strings, StringHelper: the log and section texts of TaskRunnerCore.18/.cs and the path separators of .5.
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint
-// protocol states the text (separators, SharePoint type names, date formats) carry it.
+// protocol states the text (separators, SharePoint type names, date formats) carry it. ImportDocuments, the task type of
+// the lookup-file route (TaskRunnerCore.4), is the library (batch) wizard's task type that the task is saved under.
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
     internal static class Localization
@@ -39,7 +40,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal static string FolderOnly => nameof(FolderOnly);
         internal static string ForwardSlash => "/";
         internal static string ImportDataCode => nameof(ImportDataCode);
-        internal static string ImportDocuments => nameof(ImportDocuments);
+        internal static string ImportDocuments => Pelvera.DocKIT.AllList.Updating.ListManagement.LibraryTaskTypeName;
         internal static string ItemActionError => nameof(ItemActionError);
         internal static string Item_Level_Metadata_Read_Error => nameof(Item_Level_Metadata_Read_Error);
         internal static string LinkTitleNoMenu => nameof(LinkTitleNoMenu);

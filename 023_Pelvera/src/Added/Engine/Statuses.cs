@@ -38,9 +38,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal const string ErrorDelimiterLiteral = nameof(ErrorDelimiterLiteral);
     }
 
+    // The task kinds whose item takes its values from the lookup file's row (TaskRunnerCore.10 AssignMetadata): the
+    // library (batch) task reads its CSV file so.
     internal static class TaskKnowing
     {
-        internal const string CSV = nameof(CSV);
+        internal const string CSV = Pelvera.DocKIT.AllList.Updating.ListManagement.LibraryTaskTypeName;
         internal const string HTML = nameof(HTML);
         internal const string XLS = nameof(XLS);
     }

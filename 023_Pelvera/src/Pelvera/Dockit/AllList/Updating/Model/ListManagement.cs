@@ -28,6 +28,9 @@ namespace Pelvera.DocKIT.AllList.Updating
         public const string GetTaskDetails = nameof(GetTaskDetails);
         public const string GetTaskMetadata = nameof(GetTaskMetadata);
         public const string Import = nameof(Import);
+        // The library (batch) wizard's task type, as 022's TaskWizardManager.LibraryTaskTypeName() gives it (VB sees this
+        // class under both casings of its namespace, so 022 returns the same text); the engine's lookup-file route.
+        public const string LibraryTaskTypeName = nameof(LibraryTaskTypeName);
         public const string InfoHeadingPrefix = nameof(InfoHeadingPrefix);
         public const string InfoHeadingPrefix1 = nameof(InfoHeadingPrefix1);
         public const string InputHeading = nameof(InputHeading);

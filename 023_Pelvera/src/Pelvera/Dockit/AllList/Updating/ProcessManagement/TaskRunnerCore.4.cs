@@ -91,6 +91,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         if (!CanProceed)
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Localization.UpdateProcess, Localization.CategroyUpdate, Localization.UserCancellation, i.ToString());
+                            // The run ends for the reason Update gives (TaskRunnerCore.5), not as a run that never began.
+                            _updateResult = !CanContinueUpdate ? UpdateResult.CouldntContinue : IsTaskCancelled ? UpdateResult.InCompleteByCancellation : UpdateResult.InCompleteByEvalLimit;
                             break;
                         }
 
@@ -218,19 +220,25 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 {
                                     // Without mixed actions, one action from the metadata settings
                                     // applies to every row; OverwriteVersion maps to Update with
-                                    // no version suppression.
+                                    // no version suppression. The options page (022 FileVersionStatusView)
+                                    // saves InsertNewItems, UpdateWithTracking, UpdateWithOutFileVersion
+                                    // and OverwriteItems for the same choices.
                                     switch (_taskSettings.Metadata.ItemAction)
                                     {
                                         case ItemActionOptions.CreateNew:
+                                        case ItemActionOptions.InsertNewItems:
                                             _action = ItemActionOptions.CreateNew;
                                             break;
                                         case ItemActionOptions.UpdateOrCreate:
                                             _action = ItemActionOptions.UpdateOrCreate;
                                             break;
                                         case ItemActionOptions.OverwriteItem:
+                                        case ItemActionOptions.OverwriteItems:
                                             _action = ItemActionOptions.OverwriteItem;
                                             break;
                                         case ItemActionOptions.OverwriteVersion:
+                                        case ItemActionOptions.UpdateWithTracking:
+                                        case ItemActionOptions.UpdateWithOutFileVersion:
                                             _action = ItemActionOptions.Update;
                                             break;
                                         case ItemActionOptions.Delete:
@@ -392,6 +400,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         {
                             // The destination is unescaped before use, so stored URLs may be
                             // percent-encoded; a missing or empty destination skips the row.
+                            // A batch file with no destination column (the library wizard's) updates the
+                            // task's own list.
+                            if (!dataRow.Table.Columns.Contains(Localization.DESTINATION_FILE))
+                                _destinationPath = _taskSettings.DestinationSite.URL.TrimEnd('/') + Localization.ForwardSlash + _taskSettings.DestinationSite.TargetLibraryUrl.Trim('/');
+                            else
                             _destinationPath = System.DBNull.Value.Equals(dataRow[Localization.DESTINATION_FILE]) ? "" : dataRow[Localization.DESTINATION_FILE].ToString();
                             _destinationPath = UnescapeDataString(_destinationPath);
                             _actionBaseUrl = _destinationPath;                                                      
@@ -483,7 +496,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                                 }
                                                 else
                                                 {
-                                                    _referenceField = GetReferenceField(_referenceColumnDisplayName);
+                                                    // The lookup file's row key (CSV_ID) names the item by its ID.
+                                                    _referenceField = GetReferenceField(String.Equals(_referenceColumnDisplayName, Pelvera.DocKIT.AllList.Updating.Model.Consts.CSV_ID, StringComparison.OrdinalIgnoreCase) ? "ID" : _referenceColumnDisplayName);
                                                 }
                                             }
                                         }

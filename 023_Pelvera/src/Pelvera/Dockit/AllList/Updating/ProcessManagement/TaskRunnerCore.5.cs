@@ -67,7 +67,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             // with each folder name it creates.
             _actionReferenceValue = _referenceValue;
 
-            // Only these three types set folderHolder. Any other type leaves it null, and the
+            // Only these types set folderHolder. Any other type leaves it null, and the
             // folder steps below need it.
             switch (objectTypeHolder)
             {
@@ -77,6 +77,13 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     folderHolder = tmpWeb.GetRootFolder();
                     _actionBaseUrl = folderHolder.BaseUrl();
                     break;
+                case Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.List:
+                    // The destination is the list itself (TaskRunnerCore.4 GetRemoteObject): its items are
+                    // looked up in its root folder.
+                    folderHolder = _destinationList.GetRootFolder();
+                    _actionBaseUrl = folderHolder.BaseUrl();
+                    break;
+                case Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Folder:
                 case Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.RootFolder:
                     folderHolder = RemoteObject as Folder;
                     _actionBaseUrl = folderHolder.BaseUrl();
