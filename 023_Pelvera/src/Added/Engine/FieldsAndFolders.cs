@@ -56,12 +56,13 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             private readonly Pelvera.Dockit.AllList.Updating.ListManagement.ListItem _item;
             internal SharePointFolderItems(Pelvera.Dockit.AllList.Updating.ListManagement.ListItem item) { _item = item; }
             public void SetSpecificFieldValue(string internalName, object value) { _item.SetValue(internalName, value); }
+            internal void SetSpecificFieldValue(Pelvera.SharePoint.Remoting.Field field, object value) { _item.SetValue(field.InternalName, value); }
             public bool Update() { return _item.Update(); }
         }
     }
 
     /// <summary>The destination list with the lookup settings the run gives it (TaskRunnerCore.6).</summary>
-    internal class SharePointList : Pelvera.SharePoint.Remoting.List
+    internal partial class SharePointList : Pelvera.SharePoint.Remoting.List
     {
         public object ButtonSettings { get; private set; }
         public string DateFormat { get; private set; }

@@ -81,8 +81,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public Dictionary<string, object> FieldValues { get { return ClientItem.FieldValues; } }
         public string ContentTypeName { get { return Convert.ToString(Value("ContentType")); } }
         public string ApprovalStatus { get { return Convert.ToString(Value("_ModerationStatus")); } }
-        public object CreatedBy { get { return Value("Author"); } }
-        public object ModifiedBy { get { return Value("Editor"); } }
+        public new object CreatedBy { get { return Value("Author"); } }
+        public new object ModifiedBy { get { return Value("Editor"); } }
 
         private object Value(string name)
         {
@@ -125,6 +125,14 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             return new Folder(_context, _webUrl, _serverRelativeUrl + "/" + (relativePath ?? string.Empty).Trim('/'));
         }
 
+        /// <summary>A new list item in this folder (CreateNewListItem, TaskRunnerCore.5): Update adds it to the list.</summary>
+        public Pelvera.Dockit.AllList.Updating.ListManagement.ListItem GetFolderAt()
+        {
+            Csom.List list = Load().ListItemAllFields.ParentList;
+            Csom.ListItem item = list.AddItem(new Csom.ListItemCreationInformation { FolderUrl = _serverRelativeUrl });
+            return new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(item);
+        }
+
         /// <summary>The list item (file or folder) named in this folder, or null.</summary>
         public object GetListItem(string name, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType, Pelvera.SharePoint.Remoting.SPViewScope scope)
         {
@@ -149,6 +157,26 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
 
         public void Dispose() { _folder = null; }
+
+        /// <summary>The folder as the remote object model's folder (TaskRunnerCore.16's folder setters take it).</summary>
+        public static implicit operator Pelvera.DocKIT.AllList.Updating.RemoteFolder(Folder folder)
+        {
+            if (folder == null)
+            {
+                return null;
+            }
+            return folder.OpenRemoteList().GetFolder(folder._serverRelativeUrl);
+        }
+
+        /// <summary>The list that holds the folder, opened in the remote object model.</summary>
+        internal Pelvera.DocKIT.AllList.Updating.RemoteList OpenRemoteList()
+        {
+            Csom.List list = Load().ListItemAllFields.ParentList;
+            Csom.Folder root = list.RootFolder;
+            _context.Load(root);
+            _context.ExecuteQuery();
+            return Pelvera.DocKIT.AllList.Updating.RemoteList.Open(_webUrl, root.ServerRelativeUrl, _context.Credentials);
+        }
 
         /// <summary>The web that holds the folder.</summary>
         public class FolderWeb

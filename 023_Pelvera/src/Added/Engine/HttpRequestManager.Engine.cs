@@ -59,19 +59,6 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             requestManager.CancelRequest(requestType);
         }
 
-        /// <summary>Connects to the web that holds the URL (webUrl gets the web's URL); null when it can't be reached.</summary>
-        public static SharePointWeb GetListData(this HttpRequestManager requestManager, string url, ref string webUrl, Pelvera.Windows.Application.UI.ProcessStatusUpdater updater)
-        {
-            string fileUrl = string.Empty;
-            Pelvera.SharePoint.Remoting.SPWeb web = requestManager.Connect(url, ref fileUrl, updater);
-            if (web == null)
-            {
-                return null;
-            }
-            webUrl = web.Url;
-            return new SharePointWeb(web);
-        }
-
         public static void SubmitClientRequest(this HttpRequestManager requestManager, RequestType requestType, object requestHandler, bool usingResumedRequest)
         {
             requestManager.ProcessSPData(requestType, requestHandler, usingResumedRequest, string.Empty);

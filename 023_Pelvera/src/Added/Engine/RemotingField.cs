@@ -36,6 +36,20 @@ namespace Pelvera.SharePoint.Remoting
         public StringCollection Choices { get; private set; }
         public bool SelectedForImport { get; set; }
 
+        /// <summary>The remote object model's field this field was read from (null for a field made by the engine).</summary>
+        internal __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 _remote;
+
+        /// <summary>The field as the remote object model's field (the one it was read from).</summary>
+        public static implicit operator __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339(Field field)
+        {
+            return field != null ? field._remote : null;
+        }
+
+        public static implicit operator Field(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field)
+        {
+            return (Pelvera.Dockit.AllList.Updating.ProcessManagement.Field)field;
+        }
+
         // Lookup/reference columns whose values the engine caches locally.
         public bool CacheLookupLocally { get; set; }
         public bool CacheReferenceLocally { get; set; }
@@ -53,8 +67,8 @@ namespace Pelvera.SharePoint.Remoting
 
         /// <summary>The list this field belongs to.</summary>
         public List ListInfo { get; set; }
-        /// <summary>The URL of the site that holds the list.</summary>
-        public string Site { get { return ListInfo != null ? ListInfo.SiteUrl : string.Empty; } }
+        /// <summary>The site that holds the list, through which the column reaches the site's term store.</summary>
+        public ListWeb.TargetSite Site { get { return ListInfo != null && ListInfo.Web != null ? ListInfo.Web.TargetDetails.TempSite : null; } }
 
         public bool IsCachingRequired()
         {
@@ -75,6 +89,14 @@ namespace Pelvera.SharePoint.Remoting
             return AllowFillIn;
         }
 
+        /// <summary>The value in the form the column stores it (TaskRunnerCore_2's folder values); returns the error, empty when it converts.</summary>
+        public string CompileMetadataValue(string value, ref string compiledValue, ref string columnName, bool isFolder)
+        {
+            columnName = InternalName;
+            string typeName = TypeAsString;
+            return ConvertToNativeStoreFormat(value, ref compiledValue, ref typeName, isFolder);
+        }
+
         /// <summary>The value as the column stores it: a choice is matched case-blind to the column's choice.</summary>
         public string CompileMetadataValue(string value)
         {
@@ -86,11 +108,17 @@ namespace Pelvera.SharePoint.Remoting
             return choice ?? value;
         }
 
-        /// <summary>A term of a closed term set: the label under the root term, or empty when the set does not hold it.</summary>
-        public string ResolveClosedTermSetTerm(string term)
+        /// <summary>A term of a closed term set (its label and id, from the stored value "label|id"), or null when the set
+        /// does not hold it.</summary>
+        public Pelvera.Dockit.AllList.Updating.Model.TermDetails ResolveClosedTermSetTerm(string term)
         {
             string compiled;
-            return _cachedValues.TryGetValue(term ?? string.Empty, out compiled) ? compiled : string.Empty;
+            if (!_cachedValues.TryGetValue(term ?? string.Empty, out compiled) || string.IsNullOrEmpty(compiled))
+            {
+                return null;
+            }
+            string[] parts = compiled.Split('|');
+            return new Pelvera.Dockit.AllList.Updating.Model.TermDetails(parts[0], parts.Length > 1 ? parts[1] : string.Empty, term);
         }
 
         /// <summary>Adds a known term (label → stored value) of this column.</summary>
@@ -188,6 +216,13 @@ namespace Pelvera.SharePoint.Remoting
             return this.FirstOrDefault(f => string.Equals(f.InternalName, name, StringComparison.OrdinalIgnoreCase))
                 ?? this.FirstOrDefault(f => string.Equals(f.DisplayName, name, StringComparison.OrdinalIgnoreCase));
         }
+
+        public Pelvera.Dockit.AllList.Updating.ProcessManagement.Field GetFieldByInternalName(string internalName)
+        {
+            return this.FirstOrDefault(f => string.Equals(f.InternalName, internalName, StringComparison.OrdinalIgnoreCase));
+        }
+
+        public Pelvera.Dockit.AllList.Updating.ProcessManagement.Field GetFieldByName(string name) { return Load(name); }
     }
 
     /// <summary>The destination list as the engine's list cache reads it.</summary>
@@ -264,6 +299,30 @@ namespace Pelvera.SharePoint.Remoting
                 _context = context;
             }
 
+            /// <summary>Creates the labels of the path (separated by '/') as terms below the parent term, each below the one
+            /// before; returns the last term created.</summary>
+            public Pelvera.Dockit.AllList.Updating.Model.TermDetails AddTermToClosedTermSet(string parentTermGuid, string parentTermLabel, string remainingLabels)
+            {
+                Microsoft.SharePoint.Client.Taxonomy.TermStore store = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore();
+                _context.Load(store);
+                _context.ExecuteQuery();
+                Microsoft.SharePoint.Client.Taxonomy.Term parent = store.GetTerm(new Guid(parentTermGuid));
+                string path = parentTermLabel;
+                Pelvera.Dockit.AllList.Updating.Model.TermDetails result = null;
+                foreach (string label in remainingLabels.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries))
+                {
+                    Guid id = Guid.NewGuid();
+                    parent = parent.CreateTerm(label.Trim(), store.DefaultLanguage, id);
+                    _context.ExecuteQuery();
+                    path = path + "/" + label.Trim();
+                    result = new Pelvera.Dockit.AllList.Updating.Model.TermDetails(label.Trim(), id.ToString(), path);
+                }
+                return result;
+            }
+
+            /// <summary>Drops the loaded term store and the terms saved in it, so that the next use reads them again.</summary>
+            public void RefreshCache() { _store = null; }
+
             /// <summary>The site's default keyword term store, loaded on first use.</summary>
             public TermStoreInfo DefaultKeywordTermStore
             {
@@ -274,7 +333,7 @@ namespace Pelvera.SharePoint.Remoting
                         Microsoft.SharePoint.Client.Taxonomy.TermStore store = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore();
                         _context.Load(store);
                         _context.ExecuteQuery();
-                        _store = new TermStoreInfo { Guid = store.Id, Name = store.Name };
+                        _store = new TermStoreInfo(_context) { Guid = store.Id, Name = store.Name };
                     }
                     return _store;
                 }
@@ -283,8 +342,67 @@ namespace Pelvera.SharePoint.Remoting
 
         internal class TermStoreInfo
         {
+            private readonly Microsoft.SharePoint.Client.ClientContext _context;
+            private readonly Dictionary<string, Pelvera.Dockit.AllList.Updating.Model.TermDetails> _saved = new Dictionary<string, Pelvera.Dockit.AllList.Updating.Model.TermDetails>(StringComparer.OrdinalIgnoreCase);
+
+            internal TermStoreInfo(Microsoft.SharePoint.Client.ClientContext context) { _context = context; }
+
             public Guid Guid { get; set; }
             public string Name { get; set; }
+
+            private Microsoft.SharePoint.Client.Taxonomy.TermSet Keywords()
+            {
+                return Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore().KeywordsTermSet;
+            }
+
+            /// <summary>The keyword with that label (a term saved before, or one of the store's keyword set), or null.</summary>
+            public Pelvera.Dockit.AllList.Updating.Model.TermDetails GetTermByLabel(int lcid, string label, Guid termStoreId)
+            {
+                Pelvera.Dockit.AllList.Updating.Model.TermDetails saved;
+                if (_saved.TryGetValue(label, out saved))
+                {
+                    return saved;
+                }
+                Microsoft.SharePoint.Client.Taxonomy.LabelMatchInformation match = new Microsoft.SharePoint.Client.Taxonomy.LabelMatchInformation(_context)
+                {
+                    TermLabel = label,
+                    Lcid = lcid,
+                    StringMatchOption = Microsoft.SharePoint.Client.Taxonomy.StringMatchOption.ExactMatch
+                };
+                Microsoft.SharePoint.Client.Taxonomy.TermCollection terms = Keywords().GetTerms(match);
+                _context.Load(terms);
+                _context.ExecuteQuery();
+                foreach (Microsoft.SharePoint.Client.Taxonomy.Term term in terms)
+                {
+                    return new Pelvera.Dockit.AllList.Updating.Model.TermDetails(term.Name, term.Id.ToString(), term.PathOfTerm);
+                }
+                return null;
+            }
+
+            /// <summary>Adds the label to the store's keywords; null when the keyword set takes no new term.</summary>
+            public Pelvera.Dockit.AllList.Updating.Model.TermDetails AddTermAndResolve(string label)
+            {
+                try
+                {
+                    Microsoft.SharePoint.Client.Taxonomy.TermStore store = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore();
+                    _context.Load(store);
+                    _context.ExecuteQuery();
+                    Guid id = Guid.NewGuid();
+                    store.KeywordsTermSet.CreateTerm(label, store.DefaultLanguage, id);
+                    _context.ExecuteQuery();
+                    return new Pelvera.Dockit.AllList.Updating.Model.TermDetails(label, id.ToString(), label);
+                }
+                catch (Microsoft.SharePoint.Client.ServerException)
+                {
+                    return null;
+                }
+            }
+
+            /// <summary>Keeps a resolved term, so that the label resolves without a request next time.</summary>
+            public void SaveTerm(Pelvera.Dockit.AllList.Updating.Model.TermDetails term)
+            {
+                _saved[term.Label] = term;
+            }
         }
     }
 }
@@ -294,6 +412,30 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
     /// <summary>The list field under the name TaskRunnerCore.2 gives it.</summary>
     internal class Field : Pelvera.SharePoint.Remoting.Field
     {
+        private System.Collections.Generic.List<string> _options;
+
+        /// <summary>True for a choice column (radio buttons, check boxes, or a fill-in text), whose options the reference
+        /// column is matched against.</summary>
+        public bool IsCreationRdoCbxTxt
+        {
+            get { return string.Equals(TypeAsString, "Choice", StringComparison.OrdinalIgnoreCase) || string.Equals(TypeAsString, "MultiChoice", StringComparison.OrdinalIgnoreCase); }
+        }
+
+        /// <summary>Reads the choice column's options for the run (the run's folder is where its lookups are cached).</summary>
+        public void ProcessOptionCXBXTV(string taskRunPath)
+        {
+            _options = new System.Collections.Generic.List<string>();
+            foreach (string choice in Choices)
+            {
+                _options.Add(choice);
+            }
+        }
+
+        /// <summary>True when the column's options were read and it has some.</summary>
+        public bool HasData()
+        {
+            return _options != null && _options.Count > 0;
+        }
     }
 }
 
@@ -310,6 +452,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 return null;
             }
             Field result = new Field();
+            result._remote = field;
             result.InternalName = field.GetInternalName();
             result.DisplayName = field.GetDisplayName();
             result.TypeAsString = field.GetFieldType();
