@@ -25,7 +25,7 @@ Public Class UpdaterJobsTests
         Directory.CreateDirectory(logFolder)
         ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = root
         Try
-            ' What the runner saves for a run that failed before it reached its list (UpdateRunner.TrackListItemProcessCount).
+            ' What the runner saves for a run that failed before it reached its list (the engine's TaskRunnerCore.TrackListItemProcessCount).
             Dim counts As New ExportProcessResult()
             Dim details As ExportProcessResult.TaskProcessDetailsRow = counts.TaskProcessDetails.NewTaskProcessDetailsRow()
             details.TotalTaskErrorCount = 1
