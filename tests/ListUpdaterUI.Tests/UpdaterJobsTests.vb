@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports Pelvera.DocKIT.AllList.Updating.Schema
 Imports Pelvera.Windows.Application.Data
 Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.Windows.Application.UI
@@ -15,23 +14,33 @@ Public Class UpdaterJobsTests
 
     ''' <summary>
     ''' Job 4, a run's results: "task type results folder" opens the results viewer in its window with one tab per
-    ''' page, statistics first, loaded from the counts that the runner saved in the run's activity log folder; the
-    ''' window's save command (after its file dialog) writes the pages to a workbook. A folder that holds no run opens nothing.
+    ''' page, statistics first, loaded from the counts that the engine (023's TaskRunnerCore) saved in the run's activity
+    ''' log folder, and the settings page's source, the run's copy of the task, beside them; the window's save command
+    ''' (after its file dialog) writes the pages to a workbook. A folder that holds no run opens nothing.
     ''' </summary>
     <Fact>
     Public Sub ResultsArgumentsShowTheRunsStatisticsAndSaveThemToAWorkbook()
         Dim root As String = Path.Combine(Path.GetTempPath(), "allListResults_" & Guid.NewGuid().ToString("N"))
         Dim logFolder As String = Path.Combine(root, "ActivityLogFolder")
-        Directory.CreateDirectory(logFolder)
+        Directory.CreateDirectory(root)
+        Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(root, "data"))
         ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = root
         Try
-            ' What the runner saves for a run that failed before it reached its list (the engine's TaskRunnerCore.TrackListItemProcessCount).
-            Dim counts As New ExportProcessResult()
-            Dim details As ExportProcessResult.TaskProcessDetailsRow = counts.TaskProcessDetails.NewTaskProcessDetailsRow()
-            details.TotalTaskErrorCount = 1
-            counts.TaskProcessDetails.AddTaskProcessDetailsRow(details)
-            counts.WriteXml(Path.Combine(logFolder, "ListItemProcessCountFile"))
-            Call New LibrarySettings().WriteXml(Path.Combine(logFolder, "ListSettingsFile"))
+            ' A run of a saved library task that does not reach its list (no connection is handed in behind the request-parity
+            ' check): the engine counts the row's error and saves the counts and its copy of the task.
+            Dim lookupFile As String = Path.Combine(root, "contacts.csv")
+            IO.File.WriteAllText(lookupFile, "CSV_ID,Status" & vbCrLf & "1,Done" & vbCrLf)
+            Dim task As TaskSettings = TaskSettings.CreateInstance("", "LibraryTaskTypeName")
+            task.TaskName = "UpdateContacts"
+            task.DestinationSite.URL = "http://127.0.0.1/sites/results"
+            task.DestinationSite.TargetLibraryUrl = "Lists/Contacts"
+            task.BatchOptions.BatchFileName = lookupFile
+            task.Lookup.MetadataFile = lookupFile
+            Assert.True(task.Save(True))
+            Dim runner As New Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerCore("UpdateContacts", "LibraryTaskTypeName", Nothing, Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode.Windows, Nothing)
+            Assert.True(runner.CreateTaskActivityPersistance(root))
+            runner.RunTask("UpdateContacts", False)
+            runner.CloseTaskActivityPersistance()
 
             Dim workbook As String = Path.Combine(root, "results.xlsx")
             Dim tabs As String() = Nothing
@@ -62,7 +71,7 @@ Public Class UpdaterJobsTests
                                            window.DialogResult = DialogResult.Cancel
                                        End Sub
                 timer.Start()
-                Assert.True(ListUpdater.Startup.Run({"UpdateContacts", "AllListUpdatingBatchMode", "results", logFolder}))
+                Assert.True(ListUpdater.Startup.Run({"UpdateContacts", "LibraryTaskTypeName", "results", logFolder}))
                 timer.Stop()
             End Using
             Assert.Equal({"UpdateTaskStatistics", "UpdateTaskIgnoredActivity", "UpdateTaskErrorActivityDetails", "UpdateTaskRecordLevelActivity", "UpdateTaskSettings", "UpdateTaskResolutionToCommonErrors"}, tabs)
@@ -70,10 +79,12 @@ Public Class UpdaterJobsTests
             ' Of the sheets only the detailed log's comes out here: its rows are read through Jet OLE DB (none under Mono),
             ' and the statistics sheet of a run without lists is not written (README).
             Assert.Equal({"TaskActivityDetailsSheetName"}, OpenXmlManager.Getsheets(workbook).ToArray())
-            Assert.False(ListUpdater.Startup.Run({"UpdateContacts", "AllListUpdatingBatchMode", "results", Path.Combine(root, "NoRun")}))
+            Assert.Equal(lookupFile, TaskSettings.CreateInstance("UpdateContacts", "LibraryTaskTypeName", Path.Combine(logFolder, "TaskOptionsFileName")).BatchOptions.BatchFileName)
+            Assert.False(ListUpdater.Startup.Run({"UpdateContacts", "LibraryTaskTypeName", "results", Path.Combine(root, "NoRun")}))
         Finally
             ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
             ErrorLog.ActiveErrorLogWriter = Nothing
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
             Try
                 Directory.Delete(root, True)
             Catch
