@@ -10,7 +10,7 @@ using Xunit;
 namespace ListUpdater.Tests
 {
     /// <summary>
-    /// Job 7, the result viewer's side: a run saves its process counts and the list it worked on beside the
+    /// Job 7, the result viewer's side: a run of the engine saves its process counts and the list it worked on (by its title) beside the
     /// activity log, and a runner built with empty arguments reads them back, as 022's UpdateTaskActivityViewer
     /// does (ListItemProcessCountSet / LibrarySettingsSet.ReadXml).
     /// </summary>
@@ -32,7 +32,7 @@ namespace ListUpdater.Tests
 
                 var details = (ExportProcessResult.TaskProcessDetailsRow)viewer.ListItemProcessCountSet.TaskProcessDetails.Rows[0];
                 Assert.Equal(1, details.TotalTaskErrorCount);
-                var library = (LibrarySettings.LibraryRow)viewer.LibrarySettingsSet.Library.Rows.Find("Lists/Contacts");
+                var library = (LibrarySettings.LibraryRow)viewer.LibrarySettingsSet.Library.Rows.Find("Contacts");
                 Assert.Equal(UpdateRunnerJobTests.SiteUrl + "/Lists/Contacts", library.Url);
                 var statistics = viewer.ListItemProcessCountSet.ListProcessStatistics.Rows.Cast<ExportProcessResult.ListProcessStatisticsRow>().Single(row => row.LibraryName == library.Name);
                 Assert.Equal(1, statistics.FilesDeleted);

@@ -176,7 +176,7 @@ Public Class BatchUpdateJobTests
                 Assert.True(ListUpdater.Startup.Run({TaskName, "LibraryTaskTypeName", "results", runLogFolder}))
                 timer.Stop()
             End Using
-            Assert.Contains("LCFLibrary|Lists/Contacts", statistics)
+            Assert.Contains("LCFLibrary|Contacts", statistics)
             Assert.Contains("CountFile|2", statistics)
             Dim runCopy As TaskSettings = TaskSettings.CreateInstance(TaskName, "LibraryTaskTypeName", Path.Combine(runLogFolder, "TaskOptionsFileName"))
             Assert.Equal(lookupFile, runCopy.BatchOptions.BatchFileName)
