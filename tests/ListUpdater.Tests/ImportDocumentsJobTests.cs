@@ -3,6 +3,7 @@ using System.IO;
 using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.StandIn;
 using Pelvera.DocKIT.AllList;
+using Pelvera.Dockit.AllList.Updating.ProcessManagement;
 using Pelvera.DocKIT.AllList.Updating;
 using Pelvera.DocKIT.AllList.Updating.Model;
 using Pelvera.SharePoint.Remoting.RequestManagement;
@@ -37,7 +38,7 @@ namespace ListUpdater.Tests
                 System.IO.File.WriteAllText(lookupFile, "CSV_ID,FileOrFolderPath,Status\r\n"
                     + "1," + Path.Combine(source, "plan.txt") + ",Approved\r\n"
                     + "2," + Path.Combine(source, "notes.txt") + ",Draft\r\n");
-                TaskSettings task = TaskSettings.CreateInstance("", ListManagement.AllListUpdatingBatchMode);
+                TaskSettings task = TaskSettings.CreateInstance("", ListManagement.LibraryTaskTypeName);
                 task.TaskName = TaskName;
                 task.DestinationSite.URL = UpdateRunnerJobTests.SiteUrl;
                 task.DestinationSite.TargetLibraryUrl = "Docs";
@@ -47,8 +48,10 @@ namespace ListUpdater.Tests
                 task.Paginate = true;
                 Assert.True(task.Save(true));
 
-                var runner = new UpdateRunner(TaskName, UpdateRunner.ImportDocuments, null, SPAuthenticationMode.Windows);
+                var runner = new TaskRunnerCore(TaskName, ListManagement.LibraryTaskTypeName, null, SPAuthenticationMode.Windows, null);
+                Assert.True(runner.CreateTaskActivityPersistance(Path.Combine(root.Path, "run")));
                 Assert.Equal(RunTaskResult.Success, runner.RunTask(TaskName, false));
+                runner.CloseTaskActivityPersistance();
 
                 using (var context = new ClientContext(UpdateRunnerJobTests.SiteUrl))
                 {

@@ -79,7 +79,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
                 }
 
-                UpdateProcess();
+                if (IsFolderAction || IsDocumentImport) UpdateFolderFiles(); else UpdateProcess();
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.Information, Constants.TaskResult, _updateResult.ToString());
                 #region Update results
                 // Outcomes not listed here keep the default CouldntContinue.
