@@ -37,9 +37,17 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             {
                 if (_taskType != Localization.ImportDocuments || !_taskSettings.IsBatchFileUsedAsLookupFile)
                     return false;
-                long rowCount;
-                _taskSettings.Lookup.ReadData(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out rowCount);
-                return _taskSettings.Lookup.Table != null && _taskSettings.Lookup.Table.Columns.Contains(FileOrFolderPath);
+                try
+                {
+                    long rowCount;
+                    _taskSettings.Lookup.ReadData(_taskSettings.BatchOptions.BatchFileName, _taskSettings.BatchOptions.BatchSheetName, out rowCount);
+                    return _taskSettings.Lookup.Table.Columns.Contains(FileOrFolderPath);
+                }
+                catch (Exception)
+                {
+                    // A lookup file that can't be read is left to the row route, which logs it.
+                    return false;
+                }
             }
         }
 
