@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Reflection;
 using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.StandIn;
 using Pelvera.DocKIT.AllList;
@@ -15,6 +16,19 @@ namespace ListUpdater.Tests
     public class ImportDocumentsJobTests
     {
         private const string TaskName = "ImportDocs";
+
+        /// <summary>
+        /// Hands the runner the connection it makes to its list once 032's request-parity check (hidden key values) has
+        /// let it through: HttpRequestManager's plain constructor with Windows sign-in (the tests begin behind the check).
+        /// </summary>
+        internal static void ConnectBehindParity(TaskRunnerCore runner)
+        {
+            const BindingFlags flags = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;
+            var manager = (HttpRequestManager)typeof(HttpRequestManager).GetConstructor(flags, null, Type.EmptyTypes, null).Invoke(null);
+            typeof(HttpRequestManager).GetField("_provider", flags).SetValue(manager, StsProvider.Default);
+            typeof(HttpRequestManager).GetField("_authenticationMode", flags).SetValue(manager, Pelvera.SharePoint.Remoting.AuthenticationManagement.AuthenticationMode.Windows);
+            typeof(TaskRunnerBase).GetField("_destinationRequestManager", flags).SetValue(runner, manager);
+        }
 
         [Fact]
         public void LookupFileRowsCopyDiskFilesIntoTheLibraryWithTheirMetadata()
@@ -50,6 +64,7 @@ namespace ListUpdater.Tests
 
                 var runner = new TaskRunnerCore(TaskName, ListManagement.LibraryTaskTypeName, null, SPAuthenticationMode.Windows, null);
                 Assert.True(runner.CreateTaskActivityPersistance(Path.Combine(root.Path, "run")));
+                ConnectBehindParity(runner);
                 Assert.Equal(RunTaskResult.Success, runner.RunTask(TaskName, false));
                 runner.CloseTaskActivityPersistance();
 

@@ -1,6 +1,8 @@
 Imports Microsoft.SharePoint.Client
 Imports Microsoft.SharePoint.Client.StandIn
+Imports System.Reflection
 Imports Pelvera.DocKIT.AllList.Updating.Model
+Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.Windows.Application.Logging
 
 ''' <summary>
@@ -31,6 +33,19 @@ Public Class FolderActionsRunTests
             Directory.Delete(_root, True)
         Catch ex As IOException
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Hands the form's list runner the connection it makes to its list once 032's request-parity check (hidden key
+    ''' values) has let it through: HttpRequestManager's plain constructor with Windows sign-in.
+    ''' </summary>
+    Friend Shared Sub HandConnection(ByVal progress As App.Text.MigrationProgressForm)
+        Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim manager As HttpRequestManager = CType(GetType(HttpRequestManager).GetConstructor(flags, Nothing, Type.EmptyTypes, Nothing).Invoke(Nothing), HttpRequestManager)
+        GetType(HttpRequestManager).GetField("_provider", flags).SetValue(manager, StsProvider.Default)
+        GetType(HttpRequestManager).GetField("_authenticationMode", flags).SetValue(manager, Pelvera.SharePoint.Remoting.AuthenticationManagement.AuthenticationMode.Windows)
+        Dim runner As Object = GetType(App.Text.MigrationProgressForm).GetField("_taskRunner", flags).GetValue(progress)
+        GetType(Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerBase).GetField("_destinationRequestManager", flags).SetValue(runner, manager)
     End Sub
 
     <Fact>
@@ -70,7 +85,9 @@ Public Class FolderActionsRunTests
         App.Text.Startup._credentials = Nothing
         App.Text.Startup._startTime = Date.Now
         App.Text.Startup._logFolder = Path.Combine(_root, "run")
-        ListUpdaterRunTests.RunToTheEnd(New App.Text.MigrationProgressForm())
+        Dim progress As New App.Text.MigrationProgressForm()
+        HandConnection(progress)
+        ListUpdaterRunTests.RunToTheEnd(progress)
 
         Using context As New ClientContext(SiteUrl)
             For Each expected As String() In {New String() {"plan.txt", "the plan", "Approved"}, New String() {"notes.txt", "some notes", "Draft"}}

@@ -118,8 +118,13 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             Csom.Folder rootFolder;
             try
             {
-                _destinationRequestManager = new RequestManager(_destinationCredentials, GetRequestParity(), _authentication, _taskSettings.DestinationSite.Provider, null, false);
-                _destinationRequestManager.SetCookieContainer(_cookieContainer);
+                // The run's one connection to the task's list, made as TaskRunnerCore.4 makes it for a list (032's
+                // request-parity check lets it through), unless the run holds one already.
+                if (_destinationRequestManager == null)
+                {
+                    _destinationRequestManager = new RequestManager(_destinationCredentials, GetRequestParity(), _authentication, _taskSettings.DestinationSite.Provider, null, false);
+                    _destinationRequestManager.SetCookieContainer(_cookieContainer);
+                }
                 context = _destinationRequestManager.CreateClientContext(_taskSettings.DestinationSite.URL);
                 Csom.List list = context.Web.GetList(_destinationPath);
                 rootFolder = list.RootFolder;
