@@ -12,7 +12,10 @@ using Xunit;
 
 namespace ListUpdater.Tests
 {
-    /// <summary>Job 4: an import-documents task copies the files that its lookup file names on disk into a library, each with its row's metadata.</summary>
+    /// <summary>
+    /// Job 4: an import-documents task copies the files that its lookup file names on disk into a library, each with its
+    /// row's metadata; the folder tasks take the same route (TaskRunnerCore.FolderActions).
+    /// </summary>
     public class ImportDocumentsJobTests
     {
         private const string TaskName = "ImportDocs";
@@ -82,6 +85,64 @@ namespace ListUpdater.Tests
                             Assert.Equal(expected[1], reader.ReadToEnd());
                         }
                         Assert.Equal(expected[2], (string)item["Status"]);
+                    }
+                }
+            }
+        }
+
+        // A folder task's file that can't be copied (a new item over a file of the same name) is a failed row: the
+        // library's file stays as it was, CopyAndMove keeps that source file and moves the others, and the run is not
+        // complete.
+        [Fact]
+        public void CopyAndMoveKeepsTheFilesItCouldNotCopy()
+        {
+            using (var root = new DataRoot())
+            {
+                Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Path.Combine(root.Path, "sp"));
+                var web = SiteStore.EnsureWeb(UpdateRunnerJobTests.SiteUrl, "Updater", "TEST\\admin");
+                SiteStore.CreateList(web, "Docs", 101);
+                using (var context = new ClientContext(UpdateRunnerJobTests.SiteUrl))
+                {
+                    Microsoft.SharePoint.Client.Folder folder = context.Web.Lists.GetByTitle("Docs").RootFolder;
+                    folder.Files.Add(new FileCreationInformation { Url = "plan.txt", Content = System.Text.Encoding.UTF8.GetBytes("the old plan") });
+                    context.ExecuteQuery();
+                }
+                string source = Path.Combine(root.Path, "source");
+                Directory.CreateDirectory(source);
+                System.IO.File.WriteAllText(Path.Combine(source, "plan.txt"), "the plan");
+                System.IO.File.WriteAllText(Path.Combine(source, "notes.txt"), "some notes");
+                string lookupFile = Path.Combine(root.Path, "lookup.csv");
+                System.IO.File.WriteAllText(lookupFile, "CSV_ID,Title\r\n1,plan.txt\r\n");
+                TaskSettings task = TaskSettings.CreateInstance("", ListManagement.LibraryTaskTypeName);
+                task.TaskName = TaskName;
+                task.ActionType = BaseActionType.CopyAndMoveFolderFilesToDocLibrary;
+                task.SourcePath = source;
+                task.DestinationSite.URL = UpdateRunnerJobTests.SiteUrl;
+                task.DestinationSite.TargetLibraryUrl = "Docs";
+                task.BatchOptions.BatchFileName = lookupFile;
+                task.Lookup.MetadataFile = lookupFile;
+                task.Metadata.ReferenceOption = true;
+                task.Metadata.ReferenceColumn = "Title";
+                task.Metadata.ItemAction = ItemActionOptions.None;
+                Assert.True(task.Save(true));
+
+                var runner = new TaskRunnerCore(TaskName, ListManagement.LibraryTaskTypeName, null, SPAuthenticationMode.Windows, null);
+                Assert.True(runner.CreateTaskActivityPersistance(Path.Combine(root.Path, "run")));
+                ConnectBehindParity(runner);
+                Assert.Equal(RunTaskResult.CouldntContinue, runner.RunTask(TaskName, false));
+                runner.CloseTaskActivityPersistance();
+
+                Assert.Equal(new[] { Path.Combine(source, "plan.txt") }, Directory.GetFiles(source));
+                using (var context = new ClientContext(UpdateRunnerJobTests.SiteUrl))
+                {
+                    foreach (var expected in new[] { new[] { "plan.txt", "the old plan" }, new[] { "notes.txt", "some notes" } })
+                    {
+                        ClientResult<Stream> content = context.Web.GetFileByServerRelativeUrl("/sites/updater/Docs/" + expected[0]).OpenBinaryStream();
+                        context.ExecuteQuery();
+                        using (var reader = new StreamReader(content.Value))
+                        {
+                            Assert.Equal(expected[1], reader.ReadToEnd());
+                        }
                     }
                 }
             }
