@@ -8,6 +8,8 @@ using Pelvera.Dockit.AllList.Updating.ProcessManagement;
 using Pelvera.DocKIT.AllList.Updating;
 using Pelvera.DocKIT.AllList.Updating.Model;
 using Pelvera.SharePoint.Remoting.RequestManagement;
+using Pelvera.Windows.Application;
+using Pelvera.Windows.Application.Usage;
 using Xunit;
 
 namespace ListUpdater.Tests
@@ -145,6 +147,65 @@ namespace ListUpdater.Tests
                         }
                     }
                 }
+            }
+        }
+
+        // The evaluation gate on the folder route: each copied file counts its size towards an evaluation edition's
+        // allowance, and the run stops before the next file once it is spent (EvalLimitReached).
+        [Fact]
+        public void FolderTaskStopsOnceTheEvaluationAllowanceIsSpent()
+        {
+            EvalTypeEnum edition = Product.EvalType;
+            double allowed = EvalRestrictor.MaximumAllowedFilesCount;
+            try
+            {
+                using (var root = new DataRoot())
+                {
+                    Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Path.Combine(root.Path, "sp"));
+                    SiteStore.CreateList(SiteStore.EnsureWeb(UpdateRunnerJobTests.SiteUrl, "Updater", "TEST\\admin"), "Docs", 101);
+                    string source = Path.Combine(root.Path, "source");
+                    Directory.CreateDirectory(source);
+                    System.IO.File.WriteAllText(Path.Combine(source, "plan.txt"), "the plan");
+                    System.IO.File.WriteAllText(Path.Combine(source, "notes.txt"), "some notes");
+                    string lookupFile = Path.Combine(root.Path, "lookup.csv");
+                    System.IO.File.WriteAllText(lookupFile, "CSV_ID,Title\r\n1,plan.txt\r\n");
+                    TaskSettings task = TaskSettings.CreateInstance("", ListManagement.LibraryTaskTypeName);
+                    task.TaskName = TaskName;
+                    task.ActionType = BaseActionType.CopyAndMoveFolderFilesToDocLibrary;
+                    task.SourcePath = source;
+                    task.DestinationSite.URL = UpdateRunnerJobTests.SiteUrl;
+                    task.DestinationSite.TargetLibraryUrl = "Docs";
+                    task.BatchOptions.BatchFileName = lookupFile;
+                    task.Lookup.MetadataFile = lookupFile;
+                    Assert.True(task.Save(true));
+
+                    // An allowance (in GB, with its 5 % tolerance) that what was counted so far leaves open and one
+                    // more file of 8 bytes or more spends.
+                    ProductStatisticsManager.CreateInstance();
+                    double counted = double.Parse(ProductStatisticsManager.ProductTotalDataTransferred) - ProductStatisticsManager.DataToExclude;
+                    Product.EvalType = EvalTypeEnum.Eval;
+                    EvalRestrictor.MaximumAllowedFilesCount = (counted + 4) / 1.05 / 1073741824;
+
+                    var runner = new TaskRunnerCore(TaskName, ListManagement.LibraryTaskTypeName, null, SPAuthenticationMode.Windows, null);
+                    Assert.True(runner.CreateTaskActivityPersistance(Path.Combine(root.Path, "run")));
+                    ConnectBehindParity(runner);
+                    Assert.Equal(RunTaskResult.EvalLimitReached, runner.RunTask(TaskName, false));
+                    runner.CloseTaskActivityPersistance();
+
+                    Assert.Single(Directory.GetFiles(source));
+                    using (var context = new ClientContext(UpdateRunnerJobTests.SiteUrl))
+                    {
+                        FileCollection files = context.Web.Lists.GetByTitle("Docs").RootFolder.Files;
+                        context.Load(files);
+                        context.ExecuteQuery();
+                        Assert.Equal(1, files.Count);
+                    }
+                }
+            }
+            finally
+            {
+                Product.EvalType = edition;
+                EvalRestrictor.MaximumAllowedFilesCount = allowed;
             }
         }
     }
