@@ -32,6 +32,7 @@ namespace ListUpdater.Tests
             var manager = (HttpRequestManager)typeof(HttpRequestManager).GetConstructor(flags, null, Type.EmptyTypes, null).Invoke(null);
             typeof(HttpRequestManager).GetField("_provider", flags).SetValue(manager, StsProvider.Default);
             typeof(HttpRequestManager).GetField("_authenticationMode", flags).SetValue(manager, Pelvera.SharePoint.Remoting.AuthenticationManagement.AuthenticationMode.Windows);
+            typeof(HttpRequestManager).GetField("_credentials", flags).SetValue(manager, UpdateRunnerJobTests.StandIn.SignIn());
             typeof(TaskRunnerBase).GetField("_destinationRequestManager", flags).SetValue(runner, manager);
         }
 

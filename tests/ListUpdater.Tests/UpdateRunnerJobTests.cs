@@ -18,7 +18,38 @@ namespace ListUpdater.Tests
     /// </summary>
     public class UpdateRunnerJobTests
     {
-        internal const string SiteUrl = "http://127.0.0.1/sites/updater";
+        internal static readonly string SiteUrl = "http://127.0.0.1:" + StandIn.Port + "/sites/updater";
+
+        /// <summary>
+        /// The stand-in server the engine's connection reaches (its Connect asks the site's version over HTTP), on a free
+        /// port of this machine over the store of SP_STANDIN_ROOT, with one Windows account.
+        /// </summary>
+        internal static class StandIn
+        {
+            private static readonly SharePointServer.StandInServer Server = Start();
+
+            internal static int Port { get { return Server.Port; } }
+
+            private static SharePointServer.StandInServer Start()
+            {
+                var probe = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+                probe.Start();
+                int port = ((System.Net.IPEndPoint)probe.LocalEndpoint).Port;
+                probe.Stop();
+                var server = new SharePointServer.StandInServer(new SharePointServer.ServerOptions { Port = port, Root = SiteStore.Root, Version = "15.0.4569.1000" });
+                server.Start();
+                return server;
+            }
+
+            /// <summary>The account's credentials, its entry written to the current store.</summary>
+            internal static System.Net.NetworkCredential SignIn()
+            {
+                Directory.CreateDirectory(SiteStore.HostFolder("127.0.0.1"));
+                System.IO.File.WriteAllText(Path.Combine(SiteStore.HostFolder("127.0.0.1"), SharePointServer.Authenticator.AccountsFile),
+                    "[ { \"LoginName\": \"TEST\\\\admin\", \"Password\": \"admin-pw\", \"Provider\": \"windows\" } ]");
+                return new System.Net.NetworkCredential("admin", "admin-pw", "TEST");
+            }
+        }
         private const string TaskName = "UpdateContacts";
 
         /// <summary>A list Contacts with a Status column and two items (IDs 1 and 2), and a saved batch task over it.</summary>
@@ -81,6 +112,7 @@ namespace ListUpdater.Tests
         {
             var runner = new Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerCore(TaskName, ListManagement.LibraryTaskTypeName, null, SPAuthenticationMode.Windows, null);
             Assert.True(runner.CreateTaskActivityPersistance(root.Path));
+            ImportDocumentsJobTests.ConnectBehindParity(runner);
             try
             {
                 return runner.RunTask(TaskName, false);

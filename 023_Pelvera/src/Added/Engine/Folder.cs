@@ -133,9 +133,30 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             return new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(item);
         }
 
-        /// <summary>The list item (file or folder) named in this folder, or null.</summary>
+        /// <summary>The list item (file or folder) named in this folder, or that the CAML query (TaskRunnerCore.5: a
+        /// &lt;Where&gt; on the reference column) finds in it (in its subfolders too for a recursive scope); null when none.</summary>
         public object GetListItem(string name, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType, Pelvera.SharePoint.Remoting.SPViewScope scope)
         {
+            if (!string.IsNullOrEmpty(name) && name.TrimStart().StartsWith("<", StringComparison.Ordinal))
+            {
+                Csom.List list = Load().ListItemAllFields.ParentList;
+                string view = scope == Pelvera.SharePoint.Remoting.SPViewScope.Recursive || scope == Pelvera.SharePoint.Remoting.SPViewScope.RecursiveAll
+                    ? "<View Scope='RecursiveAll'><Query>" + name + "</Query></View>" : "<View><Query>" + name + "</Query></View>";
+                Csom.ListItemCollection found = list.GetItems(new Csom.CamlQuery { FolderServerRelativeUrl = _serverRelativeUrl, ViewXml = view });
+                _context.Load(found);
+                _context.ExecuteQuery();
+                foreach (Csom.ListItem item in found)
+                {
+                    if (Convert.ToString(item["FSObjType"]) == "1")
+                    {
+                        objectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Folder;
+                        return new Folder(_context, _webUrl, Convert.ToString(item["FileRef"]));
+                    }
+                    objectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.ListItem;
+                    return new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(item);
+                }
+                return null;
+            }
             Folder sub = GetFolderAt(name);
             if (sub.IsFolder())
             {

@@ -26,7 +26,10 @@ namespace Pelvera.SharePoint.Remoting
         public string Name { get { return InternalName; } set { InternalName = value; } }
         public string DisplayName { get; set; }
         public string Title { get { return DisplayName; } set { DisplayName = value; } }
-        public string TargetInternalName { get; set; }
+        private string _targetInternalName;
+
+        /// <summary>The column's internal name on the destination list: its own, unless a mapping names another.</summary>
+        public string TargetInternalName { get { return _targetInternalName ?? InternalName; } set { _targetInternalName = value; } }
         public Guid Guid { get; set; }
         public string TypeAsString { get; set; }
         public string FieldType { get { return TypeAsString; } set { TypeAsString = value; } }

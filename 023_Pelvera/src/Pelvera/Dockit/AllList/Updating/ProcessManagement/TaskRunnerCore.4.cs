@@ -444,8 +444,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 TaskRunnerEventSource.OnTaskRunnerMarquee(true);
                                 UpdateImportProcessUI();
                                 // A new request manager is created for each list switch, with the
-                                // shared cookie container so authentication carries over.
-                                _destinationRequestManager = new RequestManager(_destinationCredentials, GetRequestParity(), _authentication, _taskSettings.DestinationSite.Provider, null, _taskType.StartsWith(Localization.ImportDataCode));
+                                // shared cookie container so authentication carries over; a connection
+                                // the run already holds when it opens its first list serves that list.
+                                _destinationRequestManager = prevDesUrl == String.Empty && _destinationRequestManager != null ? _destinationRequestManager : new RequestManager(_destinationCredentials, GetRequestParity(), _authentication, _taskSettings.DestinationSite.Provider, null, _taskType.StartsWith(Localization.ImportDataCode));
                                 _destinationRequestManager.SetCsomApiOption(_taskSettings.DestinationSite.UseCsomApi);
                                 _destinationRequestManager.SetCookieContainer(_cookieContainer);
 
