@@ -13,11 +13,11 @@ namespace ListUpdater.Tests
         {
             using (var root = new DataRoot())
             {
-                UpdateRunnerJobTests.PrepareTask(root, "CSV_ID,Status\r\n1,Archived\r\n2,Archived\r\n", t =>
+                UpdateRunnerJobTests.PrepareTask(root, "CSV_ID,Title,Status\r\n1,Alpha,Archived\r\n2,Beta,Archived\r\n", t =>
                 {
                     t.UpdateRuleSettings.ApplyImportCondition = true;
                     t.UpdateRuleSettings.ImportIfRuleSatisfied = true;
-                    t.metadataRules.Add(new UpdateRules("Title is Alpha", "[Title] = 'Alpha'"));
+                    t.metadataRules.Add(new UpdateRules("Title is Alpha", "[TitleFormula] = 'Alpha'"));
                 });
 
                 Assert.Equal(RunTaskResult.Success, UpdateRunnerJobTests.Run(root));

@@ -164,21 +164,19 @@ namespace ListUpdater.Tests
             }
         }
 
-        // A batch column that is no field of the list fails each row: the rows go to the error activity
-        // log, the items stay as they were and the run ends incomplete.
+        // A batch column that is no field of the list is skipped (the engine's SetMetadataValues passes a column
+        // whose field is null): the row's other values are written, no row fails and the run completes.
         [Fact]
-        public void UnknownColumnFailsTheRowsAndTheRun()
+        public void UnknownColumnIsSkippedAndTheRowsOtherValuesApply()
         {
             using (var root = new DataRoot())
             {
-                PrepareTask(root, "CSV_ID,Colour\r\n1,Red\r\n");
+                PrepareTask(root, "CSV_ID,Colour,Status\r\n1,Red,Closed\r\n");
 
-                Assert.Equal(RunTaskResult.CouldntContinue, Run(root));
-                Assert.Equal("Open", StatusOf(1));
+                Assert.Equal(RunTaskResult.Success, Run(root));
+                Assert.Equal("Closed", StatusOf(1));
 
-                string[] errors = System.IO.File.ReadAllLines(Path.Combine(root.Path, "ActivityLogFolder", "ErrorActivityLogTable"));
-                Assert.Equal(2, errors.Length);
-                Assert.Contains("\"-800\"", errors[1]);
+                Assert.Single(System.IO.File.ReadAllLines(Path.Combine(root.Path, "ActivityLogFolder", "ErrorActivityLogTable")));
             }
         }
 

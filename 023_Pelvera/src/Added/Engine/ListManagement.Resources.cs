@@ -25,7 +25,8 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
         internal static string FALSE_CONST => bool.FalseString;
         internal static string FORMAT_GEATER => nameof(FORMAT_GEATER);
         internal static string FORMAT_LESSER => nameof(FORMAT_LESSER);
-        internal static string FORMAT_VALUE => nameof(FORMAT_VALUE);
+        // The rule table names a column's copy with this suffix (TaskRunnerCore.PrepareMetadataRuleTableStructure).
+        internal static string FORMAT_VALUE => "Formula";
         internal static string HASHTAG_TOSTRING => nameof(HASHTAG_TOSTRING);
         internal static string ITEMPROPERTY_NULL => nameof(ITEMPROPERTY_NULL);
         internal static string MESSAGE_ERROR_VALIDATING_METADATA_RULE => nameof(MESSAGE_ERROR_VALIDATING_METADATA_RULE);

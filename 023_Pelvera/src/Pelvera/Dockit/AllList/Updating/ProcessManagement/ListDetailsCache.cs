@@ -371,6 +371,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                   // earlier entry in AllFields.
                                   _destinationListUpdateFields[columnItem.Name] = columnItem;
                                   _externalSourceAssociatedFields[column] = columnItem;
+                                  columnItem.SelectedForImport = true;
 
                                   // Note: We are persisting the columns here alone to prevent the mixing of undesired ones especially system 
                                   // metadata columns in the created date, modified date etc.
