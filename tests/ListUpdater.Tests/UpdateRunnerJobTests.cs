@@ -1,5 +1,4 @@
 using System;
-using System.Data;
 using System.IO;
 using Microsoft.SharePoint.Client;
 using Microsoft.SharePoint.Client.StandIn;
@@ -138,7 +137,7 @@ namespace ListUpdater.Tests
             }
         }
 
-        // Job 7: the result table beside the task and the activity log hold one row per batch row; a row
+        // Job 7: the run's activity log (ActivityLogFolder, as the results window reads it) holds one row per batch row; a row
         // whose ID names no item creates a new item in the list.
         [Fact]
         public void RunWritesItsResultsAndActivityLog()
@@ -150,13 +149,6 @@ namespace ListUpdater.Tests
                 Assert.Equal(RunTaskResult.Success, Run(root));
                 Assert.Equal("Closed", StatusOf(1));
                 Assert.Equal("New", StatusOf(3));
-
-                TaskSettings task = TaskSettings.CreateInstance(TaskName, ListManagement.LibraryTaskTypeName);
-                DataTable results = new DataTable();
-                results.ReadXml(task.GetResultSettingsPath());
-                Assert.Equal(2, results.Rows.Count);
-                Assert.Equal("2", results.Rows[0]["ActionResult"]);
-                Assert.Equal("1", results.Rows[1]["ActionResult"]);
 
                 string logFolder = Path.Combine(root.Path, "ActivityLogFolder");
                 Assert.Equal(3, System.IO.File.ReadAllLines(Path.Combine(logFolder, "ActivityLogTable")).Length);

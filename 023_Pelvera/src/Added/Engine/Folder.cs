@@ -130,7 +130,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         {
             Csom.List list = Load().ListItemAllFields.ParentList;
             Csom.ListItem item = list.AddItem(new Csom.ListItemCreationInformation { FolderUrl = _serverRelativeUrl });
-            return new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(item);
+            return new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(item) { IsNew = true };
         }
 
         /// <summary>The list item (file or folder) named in this folder, or that the CAML query (TaskRunnerCore.5: a

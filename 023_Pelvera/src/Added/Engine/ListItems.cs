@@ -18,6 +18,8 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
         private Pelvera.DocKIT.AllList.Updating.RemoteFolder _remoteFolder;
         private readonly ItemProperties _properties;
         private bool _versionSuppressed;
+        /// <summary>Made by Folder.GetFolderAt for a reference that names no item: not in the list until Update.</summary>
+        internal bool IsNew;
 
         public ListItem()
         {
@@ -233,6 +235,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             }
             item.Context.ExecuteQuery();
             _properties.Changed.Clear();
+            IsNew = false;
             return true;
         }
 
@@ -259,7 +262,8 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             item.DeleteObject();
             item.Context.ExecuteQuery();
             _item = null;
-            return true;
+            // A new item stands for no item of the list: the delete drops it and fails (TaskRunnerCore.5 logs -800).
+            return !IsNew;
         }
 
         public virtual void ResetStatus()
