@@ -1,6 +1,7 @@
 Imports System.Reflection
 Imports SP = Microsoft.SharePoint.Client
 Imports Microsoft.SharePoint.Client.StandIn
+Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.DocKIT.AllList.Updating.Model
@@ -17,7 +18,9 @@ Imports Pelvera.Dockit.AllList.UIManagement.Wizards.UpdateViews
 Public Class BatchUpdateJobTests
 
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-    Private Const SiteUrl As String = "http://127.0.0.1/sites/batch"
+    ' The site on the stand-in server that the test starts (a free port of this machine): the engine's Connect asks its
+    ' version over HTTP.
+    Private Shared SiteUrl As String
     Private Const TaskName As String = "UpdateContacts"
 
     ''' <summary>
@@ -32,6 +35,13 @@ Public Class BatchUpdateJobTests
         Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(root, "data"))
         Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Path.Combine(root, "store"))
         ErrorLog.CreateErrorLogWriter(LogFileType.Text).ErrorLogPath = Path.Combine(root, "log")
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        SiteUrl = "http://127.0.0.1:" & port & "/sites/batch"
+        Dim server As New SharePointServer.StandInServer(New SharePointServer.ServerOptions With {.Port = port, .Root = Path.Combine(root, "store"), .Version = "15.0.4569.1000"})
+        server.Start()
         Try
             Dim web = SiteStore.EnsureWeb(SiteUrl, "Batch", "TEST\admin")
             SiteStore.CreateList(web, "Contacts", 100)
@@ -46,6 +56,8 @@ Public Class BatchUpdateJobTests
                 Next
                 context.ExecuteQuery()
             End Using
+            IO.File.WriteAllText(Path.Combine(SiteStore.HostFolder("127.0.0.1"), SharePointServer.Authenticator.AccountsFile),
+                "[ { ""LoginName"": ""TEST\\admin"", ""Password"": ""admin-pw"", ""Provider"": ""windows"" } ]")
             ' The lookup file (the page reads it under its lower-cased name, MappingLoadOption.vb:613: a lower-case folder
             ' here): its key column (CSV_ID, the lookup model's ID column) names each row's item.
             Dim lookupFile As String = Path.Combine(root, "contacts.csv")
@@ -142,6 +154,12 @@ Public Class BatchUpdateJobTests
             App.Text.Startup._startTime = Date.Now
             App.Text.Startup._logFolder = Path.Combine(root, "run")
             Dim progress As New App.Text.MigrationProgressForm()
+            ' The connection the form's list runner makes once 032's request-parity check has let it through.
+            Dim manager As HttpRequestManager = CType(GetType(HttpRequestManager).GetConstructor(Flags Or BindingFlags.Public, Nothing, Type.EmptyTypes, Nothing).Invoke(Nothing), HttpRequestManager)
+            GetType(HttpRequestManager).GetField("_provider", Flags).SetValue(manager, StsProvider.Default)
+            GetType(HttpRequestManager).GetField("_authenticationMode", Flags).SetValue(manager, Pelvera.SharePoint.Remoting.AuthenticationManagement.AuthenticationMode.Windows)
+            GetType(HttpRequestManager).GetField("_credentials", Flags).SetValue(manager, New Net.NetworkCredential("admin", "admin-pw", "TEST"))
+            GetType(Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerBase).GetField("_destinationRequestManager", Flags).SetValue(GetType(App.Text.MigrationProgressForm).GetField("_taskRunner", Flags).GetValue(progress), manager)
             Dim worker As Threading.Thread = CType(GetType(App.Text.MigrationProgressForm).GetField("_taskThread", Flags).GetValue(progress), Threading.Thread)
             Application.Run(progress)
             worker.Join(TimeSpan.FromSeconds(30))
@@ -181,6 +199,7 @@ Public Class BatchUpdateJobTests
             Dim runCopy As TaskSettings = TaskSettings.CreateInstance(TaskName, "LibraryTaskTypeName", Path.Combine(runLogFolder, "TaskOptionsFileName"))
             Assert.Equal(lookupFile, runCopy.BatchOptions.BatchFileName)
         Finally
+            server.Dispose()
             ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
             ErrorLog.ActiveErrorLogWriter = Nothing
             Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)

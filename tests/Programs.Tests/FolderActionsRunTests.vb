@@ -39,9 +39,10 @@ Public Class FolderActionsRunTests
     ''' Hands the form's list runner the connection it makes to its list once 032's request-parity check (hidden key
     ''' values) has let it through: HttpRequestManager's plain constructor with Windows sign-in.
     ''' </summary>
-    Friend Shared Sub HandConnection(ByVal progress As App.Text.MigrationProgressForm)
+    Friend Shared Sub HandConnection(ByVal progress As App.Text.MigrationProgressForm, Optional ByVal credentials As System.Net.NetworkCredential = Nothing)
         Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
         Dim manager As HttpRequestManager = CType(GetType(HttpRequestManager).GetConstructor(flags, Nothing, Type.EmptyTypes, Nothing).Invoke(Nothing), HttpRequestManager)
+        GetType(HttpRequestManager).GetField("_credentials", flags).SetValue(manager, credentials)
         GetType(HttpRequestManager).GetField("_provider", flags).SetValue(manager, StsProvider.Default)
         GetType(HttpRequestManager).GetField("_authenticationMode", flags).SetValue(manager, Pelvera.SharePoint.Remoting.AuthenticationManagement.AuthenticationMode.Windows)
         Dim runner As Object = GetType(App.Text.MigrationProgressForm).GetField("_taskRunner", flags).GetValue(progress)

@@ -1,3 +1,4 @@
+Imports System.Net
 Imports Microsoft.SharePoint.Client
 Imports Microsoft.SharePoint.Client.StandIn
 Imports Pelvera.DocKIT.AllList.Updating.Model
@@ -15,9 +16,12 @@ Imports Pelvera.Windows.Application.Logging
 Public Class ListUpdaterRunTests
     Implements IDisposable
 
-    Private Const SiteUrl As String = "http://127.0.0.1/sites/runner"
     Private Const TaskName As String = "UpdateContacts"
     Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "runner-tests-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _admin As New NetworkCredential("admin", "admin-pw", "TEST")
+    ' The site on the stand-in server (a free port of this machine): the engine's Connect asks its version over HTTP.
+    Private ReadOnly SiteUrl As String
+    Private ReadOnly _server As SharePointServer.StandInServer
 
     Public Sub New()
         Directory.CreateDirectory(_root)
@@ -25,9 +29,17 @@ Public Class ListUpdaterRunTests
         Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(_root, "data"))
         Dim writer As IErrorLogWriter = ErrorLog.CreateErrorLogWriter(LogFileType.Text)
         writer.ErrorLogPath = Path.Combine(_root, "log")
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        SiteUrl = "http://127.0.0.1:" & port & "/sites/runner"
+        _server = New SharePointServer.StandInServer(New SharePointServer.ServerOptions With {.Port = port, .Root = Path.Combine(_root, "store"), .Version = "15.0.4569.1000"})
+        _server.Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        _server.Dispose()
         ErrorLog.CloseErrorLogWriter(ErrorLog.ActiveErrorLogWriter)
         Environment.SetEnvironmentVariable("SP_STANDIN_ROOT", Nothing)
         Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Nothing)
@@ -48,7 +60,7 @@ Public Class ListUpdaterRunTests
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
-    Private Shared Function StatusOf(ByVal id As Integer) As String
+    Private Function StatusOf(ByVal id As Integer) As String
         Using context As New ClientContext(SiteUrl)
             Dim item As ListItem = context.Web.Lists.GetByTitle("Contacts").GetItemById(id)
             context.Load(item)
@@ -72,6 +84,8 @@ Public Class ListUpdaterRunTests
             Next
             context.ExecuteQuery()
         End Using
+        IO.File.WriteAllText(Path.Combine(SiteStore.HostFolder("127.0.0.1"), SharePointServer.Authenticator.AccountsFile),
+            "[ { ""LoginName"": ""TEST\\admin"", ""Password"": ""admin-pw"", ""Provider"": ""windows"" } ]")
         Dim batchFile As String = Path.Combine(_root, "batch.csv")
         IO.File.WriteAllText(batchFile, "CSV_ID,Status" & vbCrLf & "2,Closed" & vbCrLf & "1,Done" & vbCrLf)
         ' ListManagement.LibraryTaskTypeName, as the library wizard saves it: VB sees the class twice, under both casings of its namespace.
@@ -94,7 +108,9 @@ Public Class ListUpdaterRunTests
         App.Text.Startup._credentials = Nothing
         App.Text.Startup._startTime = Date.Now
         App.Text.Startup._logFolder = Path.Combine(_root, "run")
-        RunToTheEnd(New App.Text.MigrationProgressForm())
+        Dim progress As New App.Text.MigrationProgressForm()
+        FolderActionsRunTests.HandConnection(progress, _admin)
+        RunToTheEnd(progress)
 
         Assert.Equal("Done", StatusOf(1))
         Assert.Equal("Closed", StatusOf(2))
