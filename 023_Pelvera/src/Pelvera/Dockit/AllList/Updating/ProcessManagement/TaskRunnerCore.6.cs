@@ -200,6 +200,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 }
                                 break;
 
+                            case MetadataOptions.ColumnMapping:
+                                AddColumnMappingColumns();
+                                break;
+
                             case MetadataOptions.ImportSelected:
                                 // With ImportSelected, only the function-mapped destinations are
                                 // added here.
@@ -284,6 +288,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                         _metadataColumns.Add(metadataColumn);
                                     }
                                 }
+                                break;
+
+                            case MetadataOptions.ColumnMapping:
+                                AddColumnMappingColumns();
                                 break;
 
                             case MetadataOptions.ImportSelected:
