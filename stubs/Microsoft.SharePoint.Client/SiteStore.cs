@@ -654,7 +654,8 @@ namespace Microsoft.SharePoint.Client.StandIn
                 FieldXml("dce8262a-3ae9-45aa-aab4-83bd75fb738a", "_UIVersionString", "Version", "Text", false, true),
                 FieldXml("fdc3b2ed-5bf2-4835-a4bc-b885f3396a61", "_ModerationStatus", "Approval Status", "ModStat", true, true),
                 FieldXml("34ad21eb-75bd-4544-8c73-0e08330291fe", "_ModerationComments", "Approver Comments", "Note", true, true),
-                FieldXml("67df98f4-9dec-48ff-a553-29bece9c5bf4", "Attachments", "Attachments", "Attachments", baseType == 1, false)
+                FieldXml("67df98f4-9dec-48ff-a553-29bece9c5bf4", "Attachments", "Attachments", "Attachments", baseType == 1, false),
+                FieldXml("5cc6dc79-3710-4374-b433-61cb4a686c12", "LinkFilename", "Name", "Computed", false, true)
             };
             if (baseType == 1)
             {

@@ -8,7 +8,7 @@ using Xunit;
 
 namespace ListUpdater.Tests
 {
-    /// <summary>Job 2: the task's item action creates and deletes items and folders, one batch row each.</summary>
+    /// <summary>Job 2: the task's item action creates items (and the folder a row names) and deletes items, one batch row each.</summary>
     public class ItemFolderActionTests
     {
         internal static ListItem[] Items()
@@ -38,14 +38,16 @@ namespace ListUpdater.Tests
                 ListItem delta = Items().Single(i => (string)i["Title"] == "Delta");
                 Assert.Equal("/sites/updater/Lists/Contacts/Archive/" + delta.Id + "_.000", (string)delta["FileRef"]);
 
-                // The delete action removes the item and the folder that the rows name.
+                // The delete action removes the items that the rows name by ID, in the folder that New_Folder names (the
+                // engine finds a row's item by its reference column in that folder; deleting folders is the folder task's).
                 TaskSettings task = TaskSettings.CreateInstance("UpdateContacts", ListManagement.LibraryTaskTypeName);
-                System.IO.File.WriteAllText(task.BatchOptions.BatchFileName, "CSV_ID,Status\r\n1,\r\nArchive,\r\n");
+                System.IO.File.WriteAllText(task.BatchOptions.BatchFileName, "CSV_ID,Status,New_Folder\r\n1,,\r\n" + delta.Id + ",,Archive\r\n");
                 task.Metadata.ItemAction = ItemActionOptions.Delete;
                 Assert.True(task.Save(true));
-                Assert.Equal(RunTaskResult.Success, UpdateRunnerJobTests.Run(root));
+                Assert.Equal(RunTaskResult.Success, UpdateRunnerJobTests.Run(root, Path.Combine(root.Path, "run2")));
 
-                Assert.Equal(new[] { "Beta", "Gamma" }, Items().Select(i => (string)i["Title"]).OrderBy(t => t).ToArray());
+                Assert.Equal(new[] { "Beta", "Gamma" }, Items().Where(i => i.FileSystemObjectType == FileSystemObjectType.File)
+                    .Select(i => (string)i["Title"]).OrderBy(t => t).ToArray());
             }
         }
     }

@@ -108,10 +108,12 @@ namespace ListUpdater.Tests
             }
         }
 
-        internal static RunTaskResult Run(DataRoot root)
+        /// <summary>Runs the task with its run folder in root, or in runFolder (each run of a task has its own: the engine
+        /// copies the task's settings there without overwriting).</summary>
+        internal static RunTaskResult Run(DataRoot root, string runFolder = null)
         {
             var runner = new Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerCore(TaskName, ListManagement.LibraryTaskTypeName, null, SPAuthenticationMode.Windows, null);
-            Assert.True(runner.CreateTaskActivityPersistance(root.Path));
+            Assert.True(runner.CreateTaskActivityPersistance(runFolder ?? root.Path));
             ImportDocumentsJobTests.ConnectBehindParity(runner);
             try
             {

@@ -1,6 +1,7 @@
 // The engine's resource strings AppResource (TaskRunnerCore.5: action names, statuses, remarks, log function names).
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint/CAML
-// protocol states the text (separators, internal field and type names, query tags) carry it.
+// protocol states the text (separators, internal field and type names, query tags) carry it; S_Empty, by its name, is the empty text
+// (TaskRunnerCore.5 creates a folder itself with AddFolder(S_Empty)).
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
     internal static class AppResource
@@ -50,7 +51,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal static string RS_SubfoldersCreated => nameof(RS_SubfoldersCreated);
         internal static string RS_Success => nameof(RS_Success);
         internal static string RS_WithErrors => nameof(RS_WithErrors);
-        internal static string S_Empty => nameof(S_Empty);
+        internal static string S_Empty => string.Empty;
         internal static string WP_AttachmentReplication_Failed => nameof(WP_AttachmentReplication_Failed);
         internal static string WP_DestinationAssociated => nameof(WP_DestinationAssociated);
         internal static string WP_DestinationMetaDataNotMatched => nameof(WP_DestinationMetaDataNotMatched);

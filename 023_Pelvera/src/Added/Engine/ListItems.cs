@@ -165,7 +165,8 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
         public void SetFieldDateTimeKind(string internalName) { SetDateTimeKind(internalName, DateTimeKind.Utc); }
         public void SetFieldDateTimeKind(string internalName, DateTimeKind kind) { SetDateTimeKind(internalName, kind); }
 
-        public bool IsItem() { return ClientItem == null || ClientItem.FileSystemObjectType != Csom.FileSystemObjectType.Folder; }
+        /// <summary>True for an item the list holds (not a folder); the new item that a row creates (no ID yet) is none.</summary>
+        public bool IsItem() { return ClientItem != null && _properties["ID"] != null && ClientItem.FileSystemObjectType != Csom.FileSystemObjectType.Folder; }
         public bool IsExistingItem() { return ClientItem != null || (_remoteFolder != null && _remoteFolder.ExistsInDestination()); }
         public string VersionNo() { return Convert.ToString(_properties["_UIVersionString"]); }
         public object GetBaseObject() { return VersionNo(); }
