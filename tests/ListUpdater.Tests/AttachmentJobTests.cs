@@ -8,7 +8,12 @@ using Xunit;
 
 namespace ListUpdater.Tests
 {
-    /// <summary>Job 5: the task's attachment column adds files and folders from disk to items, and names the attachments to remove.</summary>
+    /// <summary>
+    /// Job 5: a row's action column asks to delete attachments, and the task's attachment column names them. (The engine
+    /// adds files from disk as attachments only for the export task type, TaskRunnerCore.5, whose rows hand it the item;
+    /// the library task's rows name attachments to remove, which the engine removes through the program's server service
+    /// once that service has answered its check, IsRomWSAccessible.)
+    /// </summary>
     public class AttachmentJobTests
     {
         private static string[] AttachmentsOf(int id)
@@ -24,33 +29,29 @@ namespace ListUpdater.Tests
         }
 
         [Fact]
-        public void AttachmentColumnAddsFilesFromDiskAndDeletesNamedAttachments()
+        public void ActionColumnDeletesTheAttachmentsThatTheAttachmentColumnNames()
         {
             using (var root = new DataRoot())
             {
-                string report = Path.Combine(root.Path, "report.txt");
-                System.IO.File.WriteAllText(report, "report");
-                string scans = Path.Combine(root.Path, "scans");
-                Directory.CreateDirectory(scans);
-                System.IO.File.WriteAllText(Path.Combine(scans, "page1.txt"), "1");
-                System.IO.File.WriteAllText(Path.Combine(scans, "page2.txt"), "2");
-
-                UpdateRunnerJobTests.PrepareTask(root, "CSV_ID,Status,Files\r\n1,Closed," + report + ";" + scans + "\r\n", t =>
+                UpdateRunnerJobTests.PrepareTask(root, "CSV_ID,Status,Action,Files\r\n1,Closed,DeleteAttachments,report.txt; page2.txt\r\n", t =>
                 {
+                    t.Metadata.MixedActionOption = true;
+                    t.Metadata.ActionColumn = "Action";
                     t.Metadata.AttachmentOption = true;
                     t.Metadata.AttachmentColumn = "Files";
                 });
-                Assert.Equal(RunTaskResult.Success, UpdateRunnerJobTests.Run(root));
-                Assert.Equal("Closed", UpdateRunnerJobTests.StatusOf(1));
-                Assert.Equal(new[] { "page1.txt", "page2.txt", "report.txt" }, AttachmentsOf(1));
+                using (var context = new ClientContext(UpdateRunnerJobTests.SiteUrl))
+                {
+                    ListItem item = context.Web.Lists.GetByTitle("Contacts").GetItemById(1);
+                    foreach (string name in new[] { "report.txt", "page1.txt", "page2.txt" })
+                        item.AttachmentFiles.Add(new AttachmentCreationInformation { FileName = name, ContentStream = new MemoryStream(new byte[] { 1 }) });
+                    context.ExecuteQuery();
+                }
 
-                TaskSettings task = TaskSettings.CreateInstance("UpdateContacts", ListManagement.LibraryTaskTypeName);
-                System.IO.File.WriteAllText(task.BatchOptions.BatchFileName, "CSV_ID,Files\r\n1,report.txt;page2.txt\r\n");
-                task.Metadata.ItemAction = ItemActionOptions.DeleteAttachments;
-                Assert.True(task.Save(true));
                 Assert.Equal(RunTaskResult.Success, UpdateRunnerJobTests.Run(root));
 
                 Assert.Equal(new[] { "page1.txt" }, AttachmentsOf(1));
+                Assert.Equal("Open", UpdateRunnerJobTests.StatusOf(1));
             }
         }
     }
