@@ -39,11 +39,6 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public bool IsFolderAvailable() { return IsFolder(); }
     }
 
-    /// <summary>A managed metadata column of a document whose term did not resolve (TaskRunnerCore.9).</summary>
-    internal class SPDocumentSPField : Field
-    {
-    }
-
     /// <summary>The taxonomy values of an item, set column by column (TaskRunner.Core).</summary>
     public class TaxonomyMetadata
     {
@@ -52,11 +47,6 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public System.Collections.Generic.IDictionary<string, string> Values { get { return _values; } }
 
         public void SetValue(string internalName, string value) { _values[internalName] = value; }
-    }
-
-    /// <summary>A document of the destination whose business-data values are set (TaskRunner.Core).</summary>
-    public class SPDMSItem : TaxonomyMetadata
-    {
     }
 }
 

@@ -69,7 +69,19 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public string TimeFormat { get; private set; }
         public int DefaultTaxonomyFetchCount { get; private set; }
 
-        public void SetButtonSettings(object settings) { ButtonSettings = settings; }
+        /// <summary>The task's fill-in setting: always or never add a value (term or choice) that a column lacks, else
+        /// as each column allows.</summary>
+        public void SetButtonSettings(object settings)
+        {
+            ButtonSettings = settings;
+            foreach (Field field in Fields)
+            {
+                if (Pelvera.SharePoint.Remoting.FillInFieldAppendType.AlwaysAddNewValues.Equals(settings))
+                    field.AllowFillIn = true;
+                else if (Pelvera.SharePoint.Remoting.FillInFieldAppendType.DoNotAddNewValues.Equals(settings))
+                    field.AllowFillIn = false;
+            }
+        }
         public void SetDateFormat(string format) { DateFormat = format; }
         public void SetTimeFormat(string format) { TimeFormat = format; }
         public void SetDefaultTaxonomyFetchCount(int count) { DefaultTaxonomyFetchCount = count; }

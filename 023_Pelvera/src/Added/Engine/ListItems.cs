@@ -221,7 +221,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             }
             foreach (string name in _properties.Changed)
             {
-                item[name] = _properties[name];
+                item[name] = ToClientValue(_properties[name]);
             }
             if (_versionSuppressed)
             {
@@ -234,6 +234,26 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             item.Context.ExecuteQuery();
             _properties.Changed.Clear();
             return true;
+        }
+
+        /// <summary>A managed metadata value as TaskRunnerCore.8 compiles it ("wssid;#label/term id") as the term's value;
+        /// any other value as it is.</summary>
+        private static object ToClientValue(object value)
+        {
+            string text = value as string;
+            if (text == null)
+            {
+                return value;
+            }
+            int hash = text.IndexOf(";#", StringComparison.Ordinal);
+            int slash = text.LastIndexOf('/');
+            int wssId;
+            Guid termId;
+            if (hash > 0 && slash > hash && int.TryParse(text.Substring(0, hash), out wssId) && Guid.TryParse(text.Substring(slash + 1), out termId))
+            {
+                return new Csom.Taxonomy.TaxonomyFieldValue { WssId = wssId, Label = text.Substring(hash + 2, slash - hash - 2), TermGuid = termId.ToString() };
+            }
+            return value;
         }
 
         public bool Update(ref string error)

@@ -67,6 +67,8 @@ namespace Pelvera.SharePoint.Remoting
         public string OutTermLabelInternalName { get; set; }
         public int CultureLCID { get; set; }
         public bool AllowFillIn { get; set; }
+        /// <summary>The term set whose terms a managed metadata column takes (Guid.Empty for another column).</summary>
+        public Guid TermSetId { get; set; }
 
         /// <summary>The list this field belongs to.</summary>
         public List ListInfo { get; set; }
@@ -118,10 +120,31 @@ namespace Pelvera.SharePoint.Remoting
             string compiled;
             if (!_cachedValues.TryGetValue(term ?? string.Empty, out compiled) || string.IsNullOrEmpty(compiled))
             {
-                return null;
+                return ResolveTermOfTermSet(term);
             }
             string[] parts = compiled.Split('|');
             return new Pelvera.Dockit.AllList.Updating.Model.TermDetails(parts[0], parts.Length > 1 ? parts[1] : string.Empty, term);
+        }
+
+        /// <summary>The term of the column's term set whose path ("A/B", with or without a leading '/') is the given one,
+        /// read through the list's client context; null when the set holds none. A term added next without a parent goes
+        /// into this term set.</summary>
+        private Pelvera.Dockit.AllList.Updating.Model.TermDetails ResolveTermOfTermSet(string term)
+        {
+            Pelvera.Dockit.AllList.Updating.ProcessManagement.SharePointList list = ListInfo as Pelvera.Dockit.AllList.Updating.ProcessManagement.SharePointList;
+            if (TermSetId == Guid.Empty || list == null || string.IsNullOrEmpty(term))
+            {
+                return null;
+            }
+            Microsoft.SharePoint.Client.ClientContext context = list.ClientContext;
+            list.Web.TargetDetails.TempSite.TermStoreManager.ClosedTermSetId = TermSetId;
+            Microsoft.SharePoint.Client.Taxonomy.TermCollection terms = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(context)
+                .GetDefaultSiteCollectionTermStore().GetTermSet(TermSetId).GetAllTerms();
+            context.Load(terms);
+            context.ExecuteQuery();
+            string path = string.Join(";", term.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries).Select(l => l.Trim()));
+            Microsoft.SharePoint.Client.Taxonomy.Term found = terms.FirstOrDefault(t => string.Equals(t.PathOfTerm, path, StringComparison.OrdinalIgnoreCase));
+            return found == null ? null : new Pelvera.Dockit.AllList.Updating.Model.TermDetails(found.Name, found.Id.ToString(), term);
         }
 
         /// <summary>Adds a known term (label → stored value) of this column.</summary>
@@ -208,6 +231,19 @@ namespace Pelvera.SharePoint.Remoting
         public override string ToString()
         {
             return InternalName;
+        }
+
+        /// <summary>Two fields are the same column when both were read from the same remote object model's field (the
+        /// engine turns a field into that one and back, as TaskRunnerCore.16's check of the list cache's choice columns).</summary>
+        public override bool Equals(object obj)
+        {
+            Field other = obj as Field;
+            return ReferenceEquals(this, other) || (other != null && _remote != null && ReferenceEquals(_remote, other._remote));
+        }
+
+        public override int GetHashCode()
+        {
+            return _remote != null ? _remote.GetHashCode() : base.GetHashCode();
         }
     }
 
@@ -302,20 +338,25 @@ namespace Pelvera.SharePoint.Remoting
                 _context = context;
             }
 
+            /// <summary>The term set of the column whose terms were looked up last (Field.ResolveClosedTermSetTerm).</summary>
+            internal Guid ClosedTermSetId { get; set; }
+
             /// <summary>Creates the labels of the path (separated by '/') as terms below the parent term, each below the one
-            /// before; returns the last term created.</summary>
+            /// before; returns the last term created. With the empty guid as parent, the first label is a term of the
+            /// column's term set.</summary>
             public Pelvera.Dockit.AllList.Updating.Model.TermDetails AddTermToClosedTermSet(string parentTermGuid, string parentTermLabel, string remainingLabels)
             {
                 Microsoft.SharePoint.Client.Taxonomy.TermStore store = Microsoft.SharePoint.Client.Taxonomy.TaxonomySession.GetTaxonomySession(_context).GetDefaultKeywordsTermStore();
                 _context.Load(store);
                 _context.ExecuteQuery();
-                Microsoft.SharePoint.Client.Taxonomy.Term parent = store.GetTerm(new Guid(parentTermGuid));
+                Guid parentId = new Guid(parentTermGuid);
+                Microsoft.SharePoint.Client.Taxonomy.Term parent = parentId == Guid.Empty ? null : store.GetTerm(parentId);
                 string path = parentTermLabel;
                 Pelvera.Dockit.AllList.Updating.Model.TermDetails result = null;
                 foreach (string label in remainingLabels.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries))
                 {
                     Guid id = Guid.NewGuid();
-                    parent = parent.CreateTerm(label.Trim(), store.DefaultLanguage, id);
+                    parent = parent == null ? store.GetTermSet(ClosedTermSetId).CreateTerm(label.Trim(), store.DefaultLanguage, id) : parent.CreateTerm(label.Trim(), store.DefaultLanguage, id);
                     _context.ExecuteQuery();
                     path = path + "/" + label.Trim();
                     result = new Pelvera.Dockit.AllList.Updating.Model.TermDetails(label.Trim(), id.ToString(), path);
@@ -461,6 +502,30 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             result.TypeAsString = field.GetFieldType();
             result.Required = field.IsRequired();
             result.DefaultValue = field.GetDefaultValue();
+            // A choice column's choices, and a managed metadata column's term set and whether it is open (its
+            // Customization properties TermSetId and Open); its value is written under its own name.
+            foreach (string choice in field.Field.Choices)
+            {
+                result.Choices.Add(choice);
+            }
+            result.AllowFillIn = field.Field.FillInChoice;
+            result.TaxonomyFieldValueInternalName = result.InternalName;
+            System.Xml.XmlElement node = field.Field.FieldNode;
+            if (node != null)
+            {
+                foreach (System.Xml.XmlNode property in node.SelectNodes("*[local-name()='Customization']/*[local-name()='ArrayOfProperty']/*[local-name()='Property']"))
+                {
+                    System.Xml.XmlNode name = property.SelectSingleNode("*[local-name()='Name']");
+                    System.Xml.XmlNode value = property.SelectSingleNode("*[local-name()='Value']");
+                    Guid termSetId;
+                    if (name == null || value == null)
+                        continue;
+                    if (name.InnerText == "TermSetId" && Guid.TryParse(value.InnerText, out termSetId))
+                        result.TermSetId = termSetId;
+                    else if (name.InnerText == "Open")
+                        result.AllowFillIn = string.Equals(value.InnerText, "true", StringComparison.OrdinalIgnoreCase);
+                }
+            }
             return result;
         }
     }
