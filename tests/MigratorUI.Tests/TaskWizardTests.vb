@@ -83,6 +83,46 @@ Public Class TaskWizardTests
         Assert.Equal("TEST\target-admin", saved.DestinationSite.UserContextName)
     End Sub
 
+    ' Job 2 (default task) from the start: a saved task reopened shows each stored account with its password box as
+    ' loaded; Next keeps the password of the account left so and saves the one typed anew, where 042's run reads them.
+    <Fact>
+    Public Sub ReopenedDefaultTaskKeepsItsStoredPasswordsOnNext()
+        Dim saved As TaskSettings = TaskSettings.CreateInstance("WizardJob4", "Default")
+        For Each site As SiteDetails In {saved.SourceSite, saved.DestinationSite}
+            site.URL = "http://127.0.0.1/sites/" & If(site Is saved.SourceSite, "source", "destination")
+            site.UseCurrentlyLoggedOnUser = False
+            site.SaveCredential = True
+            site.UserContextName = If(site Is saved.SourceSite, "TEST\source", "TEST\destination")
+            Assert.True(Pelvera.DMS.ProfileManagerBase.AddProfile(site.UserContextName, site.UserContextName & "-pw"))
+        Next
+        Assert.True(saved.Save(True, True, False))
+
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim wizard As Wizards.LibraryTaskWizard = Application.OpenForms.OfType(Of Wizards.LibraryTaskWizard)().Single()
+                                   Try
+                                       Dim destination As Control = wizard.Controls.Find("UserNameTextBox", True).Single(Function(box) box.Text = "TEST\destination").Parent
+                                       destination.Controls.Find("PasswordTextBox", False)(0).Text = "changed-pw"
+                                       Try
+                                           DirectCast(wizard.Controls.Find("NextButton", True)(0), Button).PerformClick()
+                                       Catch ex As Security.Cryptography.CryptographicException
+                                           ' The page's connections stop at the request parity (README); the accounts are kept before.
+                                       End Try
+                                   Finally
+                                       wizard.DialogResult = DialogResult.Abort
+                                   End Try
+                               End Sub
+        timer.Start()
+        ListUpdater.Startup.Run({"migrate", "WizardJob4", "Default"})
+        timer.Dispose()
+
+        ' What 042's run (018 TaskRunnerCore, a scheduled run) reads for the task's saved accounts.
+        saved = TaskSettings.GetTaskLevelSetting("WizardJob4", "Default")
+        Assert.Equal("TEST\source-pw", CType(Pelvera.DMS.ProfileManagerBase.GetNetworkCredential(saved.SourceSite.UserContextName), Net.NetworkCredential).Password)
+        Assert.Equal("changed-pw", CType(Pelvera.DMS.ProfileManagerBase.GetNetworkCredential(saved.DestinationSite.UserContextName), Net.NetworkCredential).Password)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("PELVERA_SCHEDULER_STORE", Nothing)
         Environment.SetEnvironmentVariable("CREDENTIAL_STORE_PATH", Nothing)

@@ -40,10 +40,15 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
                                                             End Sub
         End Sub
 
+        ''' <summary>What the password box shows for an account kept as a stored profile (as the batch task page's
+        ''' WindowsTaskPassword): left so, the account keeps its stored password.</summary>
+        Private Const StoredPassword As String = NameOf(StoredPassword)
+
         Friend Sub LoadFrom(ByVal site As SiteDetails)
             UrlTextBox.Text = site.URL
             CurrentUserCheckBox.Checked = site.UseCurrentlyLoggedOnUser
             UserNameTextBox.Text = site.UserContextName
+            If Not site.UseCurrentlyLoggedOnUser AndAlso Pelvera.DMS.ProfileManagerBase.IsProfileExists(site.UserContextName) Then PasswordTextBox.Text = StoredPassword
         End Sub
 
         Friend Sub SaveTo(ByVal site As SiteDetails, ByVal withUrl As Boolean)
@@ -52,8 +57,9 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
             site.UserContextName = If(CurrentUserCheckBox.Checked, Environment.UserDomainName & "\" & Environment.UserName, UserNameTextBox.Text.Trim())
             ' A typed account is kept as a stored profile with its password (as the task settings pages keep theirs): those
             ' pages list the stored profiles and keep the one the task names, and a scheduled run reads the account from it.
+            ' A password box left as loaded keeps the stored password.
             site.SaveCredential = Not CurrentUserCheckBox.Checked AndAlso site.UserContextName.Length > 0
-            If site.SaveCredential Then
+            If site.SaveCredential AndAlso PasswordTextBox.Text <> StoredPassword Then
                 Pelvera.DMS.ProfileManagerBase.LazyAddProfile(site.UserContextName, PasswordTextBox.Text)
                 Pelvera.DMS.ProfileManagerBase.CommitLazyAdd()
             End If
@@ -63,6 +69,7 @@ Namespace Pelvera.XPlica.UIManagement.Wizards.Views
         Friend Function GetCredentials() As ICredentials
             If CurrentUserCheckBox.Checked Then Return CredentialCache.DefaultNetworkCredentials
             Dim userName As String = UserNameTextBox.Text.Trim()
+            If PasswordTextBox.Text = StoredPassword Then Return Pelvera.DMS.ProfileManagerBase.GetNetworkCredential(userName)
             Dim domain As String = String.Empty
             Dim separator As Integer = userName.IndexOf("\"c)
             If separator > 0 Then
