@@ -63,4 +63,29 @@ Public Class WindowDialogsTests
         Assert.Equal(Pelvera.Windows.Application.Usage.Product.Name, caption)
     End Sub
 
+    ''' <summary>
+    ''' The run strips' refresh items (issue 41): the task manager's history Refresh reloads the selected task's runs from
+    ''' the history store, the launcher's "Refresh List" (RefreshItemList) reloads the tasks and empties the run grid; a run
+    ''' row that no store holds goes in both.
+    ''' </summary>
+    <Fact>
+    Public Sub RefreshOnTheRunStripsReloadsTheirLists()
+        Using window As New App.TaskTree.MainForm()
+            Dim grid As DataGridView = window.TaskHistoryGridView
+            Dim handle As IntPtr = grid.Handle
+            grid.Rows.Add("10:00", "10:05", "0:05", "stale", False, "alice")
+            window.RefreshTaskHistoryButton.PerformClick()
+            Assert.Equal(0, grid.Rows.Count)
+        End Using
+        Using launcher As New App.Forms.MainForm()
+            Dim runs As DataGridView = launcher.gridView
+            Dim handle As IntPtr = runs.Handle
+            runs.Rows.Add("10:00", "10:05", "0:05", "alice", False, "stale")
+            ' The designer leaves the item disabled and no line enables it.
+            launcher.helpButton.Enabled = True
+            launcher.helpButton.PerformClick()
+            Assert.Equal(0, runs.Rows.Count)
+        End Using
+    End Sub
+
 End Class

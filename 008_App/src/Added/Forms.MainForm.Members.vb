@@ -112,6 +112,12 @@ Namespace Forms
             cmbExportTask.Enabled = hasSelection
         End Sub
 
+        ''' <summary>"Refresh List" (helpButton, on the strip over the run grid; hidden and disabled in the designer):
+        ''' RefreshItemList, the tasks of the selected category reloaded.</summary>
+        Private Sub OnRefreshListClick(ByVal sender As Object, ByVal e As EventArgs) Handles helpButton.Click
+            RefreshItemList()
+        End Sub
+
         ''' <summary>Shows the saved task in the status bar while it loads.</summary>
         Private Sub ShowTaskLoader(ByVal taskName As String)
             OnProcessStatusUpdate(String.Concat(ResourceText.StatusLoadingTask, TextHelper.ToDisplayText(taskName), ResourceText.CloseParen))

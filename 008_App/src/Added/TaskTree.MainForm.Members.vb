@@ -143,6 +143,18 @@ Namespace TaskTree
             End Using
         End Sub
 
+        ''' <summary>The history strip's Refresh: the selected task's run list reloaded from the history store (LoadTaskHistory).</summary>
+        Private Sub ReloadTaskHistory(ByVal sender As Object, ByVal e As EventArgs) Handles RefreshTaskHistoryButton.Click
+            LoadSelectedTask()
+            LoadTaskHistory(TaskName)
+        End Sub
+
+        ''' <summary>The history strip's Open Log Folder: the selected run's folder, the path its history row holds
+        ''' (LoadHistoryDetails), opened as the run's activity dialog opens it.</summary>
+        Private Sub OpenRunLogFolder(ByVal sender As Object, ByVal e As EventArgs) Handles OpenLogFolderButton.Click
+            If TaskHistoryGridView.CurrentRow IsNot Nothing Then Process.Start(ActivityLogPath)
+        End Sub
+
         ''' <summary>A task-state menu item sets the state shown for the selected task.</summary>
         Private Sub OnTaskStateMenuItemClick(ByVal sender As Object, ByVal e As EventArgs)
             Dim item As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
