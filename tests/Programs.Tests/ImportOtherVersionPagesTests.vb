@@ -156,6 +156,33 @@ Public Class ImportOtherVersionPagesTests
     End Sub
 
     ''' <summary>
+    ''' Job 2 (edit a saved task) walked through every view of the metadata wizard (SimpleTaskNavigator) to Finish with
+    ''' nothing changed but the account the schedule view asks for: the task keeps its append mode for new choice values.
+    ''' </summary>
+    <Fact>
+    Public Sub EditedTaskWalkedToFinishKeepsItsAppendMode()
+        Directory.CreateDirectory(Path.Combine(Pelvera.DMS.TaskManager.TasksFolderPath, "Contoso letters"))
+        Dim savedTask As New App2.TaskSettings2("", TaskTypes.MetadataTask) With {.TaskName = "Contoso letters"}
+        savedTask.Metadata.FillInFieldAppendType = FillInFieldAppendType.UseSharePointDefault
+        savedTask.Save()
+        Dim task As New App2.TaskSettings2("Contoso letters", TaskTypes.MetadataTask)
+        Dim session As New TaskWizard.TaskConfigurator With {.TaskName = "Contoso letters", .TaskType = TaskTypes.MetadataTask, .ISNewTask = False, .ApplicationPath = _root}
+        Dim pages As New List(Of String)
+
+        Dim result As DialogResult = RunWizard(task, session, Function(panel) New TaskNavigation.SimpleTaskNavigator(panel, task),
+            Sub(page)
+                If page.GetType().Name = "ScheduleTaskPage" Then
+                    Find(page, "InteractiveProfileList").Text = "CONTOSO\importer"
+                    Find(page, "PasswordTextBox").Text = "importer-pw"
+                End If
+            End Sub, pages)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Contains("MetadataFilePage", pages)
+        Assert.Equal(FillInFieldAppendType.UseSharePointDefault, New TaskSettings("Contoso letters", TaskTypes.MetadataTask).Metadata.FillInFieldAppendType)
+    End Sub
+
+    ''' <summary>
     ''' Job 7 (check-in options of a metadata task) through the other version's metadata wizard (SimpleTaskNavigator): its
     ''' mapping templates view offers no permission options (the task's settings action), and the check-in view's choices –
     ''' overwrite a file checked out to another user, update without a new version – are in the saved task.

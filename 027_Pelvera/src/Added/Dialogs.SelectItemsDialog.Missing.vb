@@ -503,6 +503,7 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
             ImgColumn.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_ITEM_IMAGE
             SourceDataGridViewColumn.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_SOURCE_PATH
             DestinationDataGridViewColumn.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_DESTINATION_PATH
+            DisplaySize.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_CONTENT_SIZE
             CreateRootFolder.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_CREATE_TOP_LEVEL_FOLDER
             FolderTraversalDataGridViewColumn.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_FOLDER_OPTION
             Traversal.DataPropertyName = Pelvera.Dockit.Importing.Model.Res.COL_TYPE

@@ -380,11 +380,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 if (_itemsTakenActivityLogWriter != null)
                 {
-                    // In this format string, {1} is the delimiter. The columns are written in the
-                    // order date, index, source and destination, which differs from the SN,
-                    // LoggingTime order in the header.
                     _itemsTakenActivityLogWriter.WriteLine(
-                        "{0}{1}{2}{1}{3}{1}{4}",
+                        "{2}{0}{1}{0}{3}{0}{4}",
                         _textDelimiter,
                         StringFormat.DoubleQuotes(activityDate),
                         StringFormat.DoubleQuotes(index),
@@ -408,11 +405,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 if (_itemsTracker != null)
                 {
-                    // The columns written here are index, source, destination, file count, folder
-                    // count and size. The header names LoggingTime first and ActionResult last, so
-                    // the header does not describe these columns.
                     _itemsTracker.WriteLine(
-                        "{0}{1}{2}{1}{3}{1}{4}{1}{5}{1}{6}",
+                        "{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}",
                         _textDelimiter,
                         StringFormat.DoubleQuotes(index),
                         StringFormat.DoubleQuotes(sourcePath),
@@ -451,7 +445,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 if (_activityLogWriter != null)
                 {
                     _activityLogWriter.WriteLine(
-                            "{0}{1}{2}{1}{3}{1}{4}{1}{5}{1}{6}{1}{7}{1}{8}{1}{9}{1}{10}",
+                            "{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}{0}{10}",
                             jetTextDelimiter,
                             StringFormat.DoubleQuotes(_actionTime),
                             StringFormat.DoubleQuotes(_sourceIndex), // Current process index in task processing
@@ -589,7 +583,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         RetriveContainsInformation(tracker);
 
                         _activityLogWriter.WriteLine(
-                         "{0}{1}{2}{1}{3}{1}{4}{1}{5}{1}{6}{1}{7}{1}{8}{1}{9}{1}{10}{1}{11}{1}{12}{1}{13}{1}{14}",
+                         "{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}{0}{10}{0}{11}{0}{12}{0}{13}{0}{14}",
                          _textDelimiter,
                          StringFormat.DoubleQuotes(tracker.ActivtyDate),
                          StringFormat.DoubleQuotes(tracker.EntryIndex), // Current process index in task processing
@@ -609,7 +603,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     else
                     {
                         _activityLogWriter.WriteLine(
-                           "{0}{1}{2}{1}{3}{1}{4}{1}{5}{1}{6}{1}{7}{1}{8}{1}{9}{1}{10}{1}{11}",
+                           "{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}{0}{10}{0}{11}",
                            _textDelimiter,
                            StringFormat.DoubleQuotes(tracker.ActivtyDate),
                            StringFormat.DoubleQuotes(tracker.EntryIndex), // Current process index in task processing
@@ -654,7 +648,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 if (_moveActivityLogWriter != null)
                 {
                     _moveActivityLogWriter.WriteLine(
-                            "{0}{1}{2}{1}{3}{1}{4}{1}{5}{1}{6}",
+                            "{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}",
                             _textDelimiter,
                             StringFormat.DoubleQuotes(tracker.ActivtyDate),
                             StringFormat.DoubleQuotes(tracker.SourcePath), // Source path which is being processed
@@ -687,7 +681,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 if (_errorActivityLogWriter != null)
                 {
                     _errorActivityLogWriter.WriteLine(
-                        "{0}{1}{2}{1}{3}{1}{4}{1}{5}{1}{6}{1}{7}{1}{8}{1}{9}{1}{10}{1}{11}",
+                        "{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}{0}{10}{0}{11}",
                         _textDelimiter,
                         StringFormat.DoubleQuotes(tracker.ActivtyDate),
                         StringFormat.DoubleQuotes(tracker.EntryIndex), // Current process index in task processing
