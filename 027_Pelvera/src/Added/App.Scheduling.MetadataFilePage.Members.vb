@@ -2,7 +2,7 @@
 ' its date and time formats, the columns to import) calls and no file holds, joined to 010's task model as its built twin
 ' (Wizard/Pages/MappingLoadPage) reads it:
 ' - TaskSettings2.GetMetadataSettings = the metadata file (MetadataFileName/MetadataSheetName, and MappingMetadata's
-'   MetadataFile/MetadataSheet, DateFormat, TimeFormat, FillInFieldAppendType, the selected Columns as its column
+'   MetadataFile/MetadataSheet, DateFormat, TimeFormat, the selected Columns as its column
 '   filter), ExtractMetadata = IsValidMetadataTable (an OLE DB read: see README), GetRecordCount = TotalMeatadataCount,
 '   IsMetadataExtracted = an extracted table is held; GetBatchSettings/GetBatchFilePath = the batch file (BatchFile),
 '   IsBatchMode = the task's batch-file flag (_isBatchFile), ITaskSettings.GetTaskType = TaskType;
@@ -158,10 +158,6 @@ Namespace App2
 
         Public Sub SetTimeFormat(ByVal value As String)
             _task.MappingMetadata.TimeFormat = value
-        End Sub
-
-        Public Sub SetAppendMode(ByVal value As Pelvera.Dockit.Importing.Model.FillInFieldAppendType)
-            _task.MappingMetadata.FillInFieldAppendType = value
         End Sub
 
         Public Function IsMetadataExtracted() As Boolean

@@ -243,8 +243,6 @@ Public Class MetadataFilePage
         If (MetadataAvailable) Then
             FillDeselectColumns()
         End If
-        ' Append mode is forced on every load and again on every save.
-        taskSettings.GetMetadataSettings().SetAppendMode(FillInFieldAppendType.Append)
 
     End Sub
 
@@ -310,7 +308,6 @@ Public Class MetadataFilePage
         End If
 
         SaveSelectedColumns()
-        taskSettings.GetMetadataSettings().SetAppendMode(FillInFieldAppendType.Append)
         MyBase.Save()
         Navigator.IsDirty = True
     End Sub
