@@ -1,5 +1,8 @@
 using System;
+using System.Data;
 using System.IO;
+using System.Linq;
+using DocumentTools;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.Dockit.Importing.ProcessManagement;
 using Xunit;
@@ -32,6 +35,29 @@ namespace Importer.Tests
 
             Assert.Equal("the plan", _site.FileText(ImporterSite.LibraryUrl + "/Plans/plan.txt"));
             Assert.Equal("some notes", _site.FileText(ImporterSite.LibraryUrl + "/notes.txt"));
+        }
+
+        /// <summary>
+        /// The run's activity log (TaskActivity.jet), read as the results viewer reads it (020's MetadataFileHelper): each
+        /// row's values stand in its header's columns, the logging time, the entry's number, its source and destination.
+        /// </summary>
+        [Fact]
+        public void ImportRunLogsEachEntryInTheActivityLogHeadersColumns()
+        {
+            string plan = _site.SourceFile("plans/plan.txt", "the plan");
+            string batch = Path.Combine(_site.Root, "batch.csv");
+            ImporterSite.WriteEntries(batch, new[] { plan, _site.LibraryFullUrl });
+            TaskSettings task = _site.NewTask("Logged1", TaskTypeValue.ContentImport);
+            task.BatchFile.BatchFileName = batch;
+            Assert.True(task.Save(true));
+            Assert.Equal(RunTaskResult.Completed, _site.Run("Logged1", TaskTypeValue.ContentImport));
+
+            MetadataFileHelper.LoadMetadataTable(Path.Combine(_site.LogFolder, "TaskActivity.jet"), string.Empty, true);
+            MetadataFileHelper.LoadMetadataPage(0, (int)MetadataFileHelper.RowCount);
+            DataRow row = MetadataFileHelper.GetMetadataTable().Rows.Cast<DataRow>().Single(r => (string)r["SourcePath"] == plan);
+            Assert.Equal(ImporterSite.LibraryTitle + "/plan.txt", (string)row["DestinationPath"]);
+            Assert.True(DateTime.TryParse((string)row["LoggingTime"], out _));
+            Assert.True(int.TryParse((string)row["SN"], out _));
         }
     }
 }

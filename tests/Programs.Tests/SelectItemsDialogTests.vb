@@ -127,6 +127,8 @@ Public Class SelectItemsDialogTests
             WaitFor(Function() grid.Rows.Count > 0)
             Assert.Equal(source, CStr(grid.Rows(0).Cells("SourceDataGridViewColumn").Value))
             Assert.Equal(library.Url & "/2024", CStr(grid.Rows(0).Cells("DestinationDataGridViewColumn").Value))
+            ' Its Size column: the folder's content size (the one file's 11 bytes).
+            Assert.Equal("11", CStr(grid.Rows(0).Cells("DisplaySize").Value))
 
             ' F5 on the destination tree's web node loads its library again in place of the placeholder.
             destinationTree.SelectedNode = destinationTree.Nodes(0)

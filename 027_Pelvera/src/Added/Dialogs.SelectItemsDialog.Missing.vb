@@ -627,8 +627,9 @@ Namespace My.Resources
         Friend ReadOnly [date] As String = NameOf([date])
         Friend ReadOnly default_NotImplemented As String = NameOf(default_NotImplemented)
         Friend ReadOnly filesystemDrive As String = NameOf(filesystemDrive)
-        Friend ReadOnly filesystemFileCollectionName As String = NameOf(filesystemFileCollectionName)
-        Friend ReadOnly filesystemFolderCollectionName As String = NameOf(filesystemFolderCollectionName)
+        ' The traversal option an added file or folder gets (data: 010's ItemsToImport counts an item's size by it).
+        Friend ReadOnly filesystemFileCollectionName As String = Pelvera.Dockit.Importing.Model.Res.TRAVERSAL_FILE
+        Friend ReadOnly filesystemFolderCollectionName As String = Pelvera.Dockit.Importing.Model.Res.TRAVERSAL_ALL
         Friend ReadOnly filesystemFolderType As String = NameOf(filesystemFolderType)
         Friend ReadOnly itemsText As String = NameOf(itemsText)
         Friend ReadOnly loading As String = NameOf(loading)
