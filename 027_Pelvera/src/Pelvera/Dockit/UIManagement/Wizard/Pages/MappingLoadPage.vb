@@ -208,7 +208,6 @@ Public Class MappingLoadPage
         If (Me._extractionCompleted) Then
             Me.CheckSelectedItems()
         End If
-        m_TaskSettings.MappingMetadata.FillInFieldAppendType = FillInFieldAppendType.[Nothing]
     End Sub
 
     ''' <summary>
@@ -261,7 +260,6 @@ Public Class MappingLoadPage
         ' The column list is rebuilt from the checked items. A failure there is only logged, so
         ' Save still completes.
         Me.SaveSelectedColumns()
-        m_TaskSettings.MappingMetadata.FillInFieldAppendType = FillInFieldAppendType.[Nothing]
         MyBase.Save()
 
         Me.Navigator.IsDirty = True
