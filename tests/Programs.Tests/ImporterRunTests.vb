@@ -18,7 +18,7 @@ Imports Pelvera.Windows.Application.Logging
 ''' the form's event source. The site is served by the stand-in server (127.0.0.1, a free port) over the store; the
 ''' runner's connection to it is handed in behind the request-parity check.
 ''' </summary>
-Public Class ImporterRunTests
+Partial Public Class ImporterRunTests
     Implements IDisposable
 
     Private Const TaskName As String = "ImportShare"

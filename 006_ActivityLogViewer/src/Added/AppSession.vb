@@ -22,7 +22,8 @@ Namespace Core
         ''' Import history: one row per import run that the importer's runner recorded, that is per task folder of the
         ''' task history folder (GetTaskDataFolder) holding the run's statistics; the columns are named as the window
         ''' reads them. The folder keeps the task's last run: it begins with the oldest file the run left there and
-        ''' ends when the statistics were saved; the run succeeded when they count no import error.
+        ''' ends when the statistics were saved; its status is the run's own result that the runner recorded there (010
+        ''' TaskRunner.RunTask), failed when it failed or none was recorded.
         ''' </summary>
         Public Function GetImportHistory() As DataTable
             _history.Reset()
@@ -39,13 +40,12 @@ Namespace Core
                 For Each runFolder As String In Directory.GetDirectories(GetTaskDataFolder())
                     Dim statistics As String = Path.Combine(runFolder, RunStatisticsFileName)
                     If Not File.Exists(statistics) Then Continue For
-                    Dim importErrors As Integer = 0
-                    Dim process As XElement = XElement.Load(statistics).Element("TaskProcess")
-                    If process IsNot Nothing Then Integer.TryParse(CStr(process.Attribute("ImportErrors")), importErrors)
+                    Dim result As Pelvera.DocKIT.RunTaskResult
+                    If Not [Enum].TryParse(CStr(XElement.Load(statistics).Attribute("Result")), result) Then result = Pelvera.DocKIT.RunTaskResult.Failed
                     Dim began As Date = Directory.GetFiles(runFolder).Min(Function(file) IO.File.GetLastWriteTime(file))
                     Dim name As String = Path.GetFileName(runFolder)
                     _history.Rows.Add(name, Resources2.PrimaryTaskPrefix(), name, began, IO.File.GetLastWriteTime(statistics), _
-                        importErrors = 0, Pelvera.DocKIT.RunTaskResult.CompletedSuccessfully.ToString())
+                        result <> Pelvera.DocKIT.RunTaskResult.Failed AndAlso result <> Pelvera.DocKIT.RunTaskResult.FailedBeforeStart, result.ToString())
                 Next
             End If
             Return _history

@@ -116,6 +116,17 @@ Namespace GridEvents
             Return SelectedRows.Cast(Of DataGridViewRow)().ToList()
         End Function
 
+        Private _chosen As ExportItem
+
+        ''' <summary>Choosing another row (click, arrow keys) announces it as expanding does: the window lists its runs.</summary>
+        Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
+            MyBase.OnCurrentCellChanged(e)
+            Dim item As ExportItem = TryCast(CurrentRow, ExportItem)
+            If item Is Nothing OrElse item Is _chosen Then Return
+            _chosen = item
+            OnRowExpanding(item)
+        End Sub
+
         Friend Sub OnRowExpanding(ByVal item As ExportItem)
             RaiseEvent RowExpanding(Me, New RowChangingArgs(item))
             RaiseEvent RowExpanded(Me, New RowSelectionChangedArgs(item))

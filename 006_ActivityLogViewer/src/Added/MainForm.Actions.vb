@@ -23,7 +23,7 @@ Namespace Tasks
 
         ''' <summary>
         ''' Lists the task sources of the import history as rows of the task grid; the log grid
-        ''' then shows the runs of the first one.
+        ''' then shows the runs of the first one, and of the row chosen after (OnStatusProcessStart).
         ''' </summary>
         Public Sub LoadAllCategories(ByVal doesReloadRequired As Boolean) Implements RibbonLibrary.IActions.LoadAllCategories
             If Not doesReloadRequired AndAlso TaskGrid.Rows.Count > 0 Then Return
@@ -84,6 +84,20 @@ Namespace Tasks
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.LogSource(), actionName, ex.Message)
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' The status updaters' work, raised on their dialog's worker: expanding or choosing a task row
+        ''' (OnRowSelectionChanged) lists that task's runs, on the window's thread.
+        ''' </summary>
+        Private Sub OnStatusProcessStart(ByVal sender As Object, ByVal e As ProcessStartEventArgs) Handles PrimaryStatusUpdater.ProcessStart, SecondaryStatusUpdater.ProcessStart
+            If e.ProcessName <> Resources2.ExpandProcess() Then Return
+            Dim node As GridEvents.ExportItem = CType(CType(e.ProcessStartInfo, Object())(0), GridEvents.ExportItem)
+            Invoke(New MethodInvoker(Sub()
+                                         _taskName = CStr(node.Cells(Resources2.NameColumn()).Value)
+                                         LoadTaskRows(_taskName)
+                                         RefreshStatus(_taskName)
+                                     End Sub))
         End Sub
 
         ''' <summary>

@@ -539,6 +539,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(CommonLibrary.Text.ERROR_LOG_CAPTION, CommonLibrary.Text.DEBUG_LOG_CAPTION, PROCESS_MANAGER + TASK_NAME_UC, taskName, ex.Message);
             }
+            // The run's own result goes where its statistics were saved (TaskStatus.xml).
+            _runnerListStatistics?.SaveResult(returnValue);
             return returnValue;
         }
         #region Cancel Task

@@ -1,7 +1,7 @@
 // The run's statistics (missing from the first commit), written from TaskRunner's calls (TaskRunner.20 creates, fills
 // and saves it as TaskStatus.xml in the run's folder; TaskRunner.15 adds each target library's source totals; the
 // runner's Increment* counters add what each file and folder came to), in the XElement style of TaskLibrariesManager
-// and TaskEntriesManager beside it.
+// and TaskEntriesManager beside it. RunTask (TaskRunner.21) adds the run's result when it knows it.
 using System;
 using System.Linq;
 using System.Xml.Linq;
@@ -96,6 +96,17 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 new XAttribute("FileNamingRule", fileNamingRuleDetails ?? string.Empty),
                 new XAttribute("FolderNamingRule", folderNamingRuleDetails ?? string.Empty),
                 new XAttribute("MoveProcessResult", moveProcessResult ?? string.Empty)));
+        }
+
+        /// <summary>
+        /// Records the run's own result (RunTask's, after the statistics were first saved) in the saved statistics,
+        /// where the task manager (006) reads it back; nothing when this run saved no statistics.
+        /// </summary>
+        internal void SaveResult(Pelvera.DocKIT.RunTaskResult result)
+        {
+            if (_statistics == null || string.IsNullOrEmpty(TaskStatisticsPath)) return;
+            _statistics.SetAttributeValue("Result", result);
+            Save();
         }
 
         /// <summary>Writes the statistics to TaskStatisticsPath; a failure is logged with the XML, not thrown.</summary>
