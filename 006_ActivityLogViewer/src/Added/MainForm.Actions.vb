@@ -88,14 +88,18 @@ Namespace Tasks
 
         ''' <summary>
         ''' The status updaters' work, raised on their dialog's worker: expanding or choosing a task row
-        ''' (OnRowSelectionChanged) lists that task's runs, on the window's thread.
+        ''' (OnRowSelectionChanged) lists that task's runs, on the window's thread, as LoadAllCategories lists the first's.
         ''' </summary>
         Private Sub OnStatusProcessStart(ByVal sender As Object, ByVal e As ProcessStartEventArgs) Handles PrimaryStatusUpdater.ProcessStart, SecondaryStatusUpdater.ProcessStart
             If e.ProcessName <> Resources2.ExpandProcess() Then Return
             Dim node As GridEvents.ExportItem = CType(CType(e.ProcessStartInfo, Object())(0), GridEvents.ExportItem)
             Invoke(New MethodInvoker(Sub()
                                          _taskName = CStr(node.Cells(Resources2.NameColumn()).Value)
-                                         LoadTaskRows(_taskName)
+                                         Try
+                                             LoadTaskRows(_taskName)
+                                         Catch ex As Exception
+                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources2.LogSource(), Resources2.LoadTaskRowsContext(), ex.Message)
+                                         End Try
                                          RefreshStatus(_taskName)
                                      End Sub))
         End Sub
