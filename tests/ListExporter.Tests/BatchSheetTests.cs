@@ -7,7 +7,6 @@ using DocumentFormat.OpenXml.Packaging;
 using DocumentFormat.OpenXml.Spreadsheet;
 using Pelvera.SPListX.Exporting.Model;
 using Xunit;
-using Resources = Pelvera.SPListX.Exporting.Properties.Resources;
 using StringTable = ListExport.StringTable;
 
 namespace ListExporter.Tests
@@ -24,8 +23,8 @@ namespace ListExporter.Tests
         private string WriteWorkbook(string sheetName, params string[][] rows)
         {
             Directory.CreateDirectory(folder);
-            // The program's workbook extension (a resource of the program) decides that the file is read as a workbook.
-            string file = Path.Combine(folder, "batch" + Resources.OpenXmlFileExtension);
+            // A workbook as a user names it: its extension decides that the file is read as a workbook.
+            string file = Path.Combine(folder, "batch.xlsx");
             using (SpreadsheetDocument document = SpreadsheetDocument.Create(file, SpreadsheetDocumentType.Workbook))
             {
                 WorkbookPart workbook = document.AddWorkbookPart();
@@ -71,6 +70,22 @@ namespace ListExporter.Tests
             Assert.Equal(new[] { "http://127.0.0.1:1/sites/test/Lists/Tasks", "http://127.0.0.1:1/sites/test/Shared Documents" },
                 items.Rows.Cast<DataRow>().Select(r => (string)r[StringTable.Њ()]).ToArray());
             Assert.Equal("Documents", items.Rows[1][StringTable.Ќ()]);
+        }
+
+        // Job 3's run counts the task's items before it exports them (ListExporter.9.2.cs:114); Mono has no OLE DB.
+        [Fact]
+        public void ItemsWorkbook_IsCountedWithoutOleDb()
+        {
+            string file = WriteWorkbook("Lists",
+                new[] { StringTable.Њ(), StringTable.Ќ() },
+                new[] { "http://127.0.0.1:1/sites/test/Lists/Tasks", "Tasks" },
+                new[] { "http://127.0.0.1:1/sites/test/Shared Documents", "Documents" });
+            var settings = new TaskSettings();
+            settings.SetExportMode(StringTable.ReadStringAt2470Len8());
+            settings.BatchOptions.BatchFileName = file;
+            settings.BatchOptions.BatchSheetName = "Lists";
+
+            Assert.Equal(2, settings.ExportItems.GetTotalRowCount());
         }
 
         [Fact]

@@ -83,6 +83,37 @@ namespace Migrator.Tests
             }
         }
 
+        // Job 1's items: the wizard's task keeps its items in its items file, and the run (042) counts them and reads
+        // them back one page a row (035's delimiter).
+        [Fact]
+        public void RunReadsBackEachRowOfTheSavedItemsFile()
+        {
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", folder);
+            try
+            {
+                TaskSettings settings = TaskSettings.CreateInstance("Items", XPlicaTaskType.ExportOperationViaCSV);
+                Assert.True(settings.Save(true, true, false));
+                foreach (string list in new[] { "Docs", "Tasks" })
+                    settings.ExportItems.Add("http://127.0.0.1:8080/sites/a/" + list, "http://127.0.0.1:8080/sites/b/" + list, list,
+                        "http://127.0.0.1:8080/sites/a/" + list, "File", "", 1, false, false, false, "SelectedItems", 101, "", false, "", "", "", "",
+                        false, false, "", "", "");
+                settings.ExportItems.Save();
+
+                TaskSettings loaded = TaskSettings.GetTaskLevelSetting("Items", XPlicaTaskType.ExportOperationViaCSV);
+                loaded.Paginate = true;
+                ExportItemsDataFile items = loaded.ExportItems;
+
+                Assert.Equal(2, items.GetTotalRowCount());
+                items.ReadPage(1);
+                Assert.Equal("http://127.0.0.1:8080/sites/b/Tasks", items.ContentTable.Rows[0][ExportTable.DestinationPath]);
+                Assert.Equal("Tasks", items.ContentTable.Rows[0][ExportTable.SourceTitle]);
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", null);
+            }
+        }
+
         // The evaluation gate of the run loops: an evaluation edition whose export allowance can't be read has none left.
         [Fact]
         public void EvaluationEditionWithoutAllowanceIsOutsideTheLimit()

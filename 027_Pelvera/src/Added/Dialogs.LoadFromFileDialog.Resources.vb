@@ -1,6 +1,6 @@
 ' The resource strings LoadFromFileDialog (Pelvera/Dockit/UIManagement/Dialogs) reads as Resources.<name>: no resource
 ' file of the first commit holds them (in this namespace the bare name would bind to 010's empty global Resources
-' namespace). Placeholders, their own names.
+' namespace). Placeholders, their own names; the two extensions, compared with a file name, are the extensions.
 Namespace Pelvera.Dockit.UIManagement.Dialogs
     Friend NotInheritable Class Resources
         Private Sub New()
@@ -92,12 +92,12 @@ Namespace Pelvera.Dockit.UIManagement.Dialogs
         End Property
         Friend Shared ReadOnly Property xls_extension As String
             Get
-                Return NameOf(xls_extension)
+                Return ".xls"
             End Get
         End Property
         Friend Shared ReadOnly Property xlsx_extension As String
             Get
-                Return NameOf(xlsx_extension)
+                Return ".xlsx"
             End Get
         End Property
     End Class

@@ -640,7 +640,8 @@ Namespace My.Resources
         Friend ReadOnly rootNodeName As String = NameOf(rootNodeName)
         Friend ReadOnly size As String = NameOf(size)
         Friend ReadOnly text As String = NameOf(text)
-        Friend ReadOnly urlSeparator As String = NameOf(urlSeparator)
+        ' The separator the destination check strips from a path's end (data, not a text).
+        Friend ReadOnly urlSeparator As String = "/"
         Friend ReadOnly warningCaption As String = NameOf(warningCaption)
         Friend ReadOnly warningSelectDestinationText As String = NameOf(warningSelectDestinationText)
     End Module

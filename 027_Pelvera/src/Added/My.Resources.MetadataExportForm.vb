@@ -1,5 +1,6 @@
 ' The resource strings of MetadataExportForm (its designer reads Global.My.Resources.Resources.r1SA_Form1_*, its code
-' My.Resources.r1SA_Form1_*): no resource file of the first commit holds them. Placeholders, their own names.
+' My.Resources.r1SA_Form1_*): no resource file of the first commit holds them. Placeholders, their own names; the two
+' extensions, compared with a file name, are the extensions.
 Namespace My.Resources
     Partial Friend Module Resources
         Friend ReadOnly Property r1SA_Form1_009ErrorTitle() As String
@@ -159,12 +160,12 @@ Namespace My.Resources
         End Property
         Friend ReadOnly Property r1SA_Form1_114ExcelXlsExtension() As String
             Get
-                Return NameOf(r1SA_Form1_114ExcelXlsExtension)
+                Return ".xls"
             End Get
         End Property
         Friend ReadOnly Property r1SA_Form1_115ExcelXlsxExtension() As String
             Get
-                Return NameOf(r1SA_Form1_115ExcelXlsxExtension)
+                Return ".xlsx"
             End Get
         End Property
         Friend ReadOnly Property r1SA_Form1_116ExcelMetadataDateBrowseFileFilter() As String

@@ -1,5 +1,5 @@
 ' My.Resources members that the code reads and that no resource file of the part holds: a string resource returns
-' its own name, an image a blank placeholder bitmap (placeholders).
+' its own name (a file extension that the code compares with a file name: that extension), an image a blank placeholder bitmap (placeholders).
 Namespace My.Resources
     Partial Module Resources
         Public ReadOnly Property [ASSIGN_CONTENT_TYPE_FIELD_TO_ITEMS]() As String
@@ -784,12 +784,12 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [ExcelExtension]() As String
             Get
-            Return NameOf([ExcelExtension])
+            Return ".xls"
             End Get
         End Property
         Public ReadOnly Property [ExcelOpenXmlExtension]() As String
             Get
-            Return NameOf([ExcelOpenXmlExtension])
+            Return ".xlsx"
             End Get
         End Property
         Public ReadOnly Property [Excel_File_Format_Example]() As String
@@ -2584,12 +2584,12 @@ Namespace My.Resources
         End Property
         Public ReadOnly Property [ext_xls]() As String
             Get
-            Return NameOf([ext_xls])
+            Return ".xls"
             End Get
         End Property
         Public ReadOnly Property [ext_xlsx]() As String
             Get
-            Return NameOf([ext_xlsx])
+            Return ".xlsx"
             End Get
         End Property
         Public ReadOnly Property [my_resx_k]() As String
