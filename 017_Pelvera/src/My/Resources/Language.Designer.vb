@@ -58,7 +58,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to RpcMultiValueStringDoubleSeparator.
+        '''  Looks up a localized string similar to ;.
         '''</summary>
         Friend Shared ReadOnly Property RpcMultiValueStringDoubleSeparator() As String
             Get
@@ -67,7 +67,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to RpcMultiValueStringSeparator.
+        '''  Looks up a localized string similar to #.
         '''</summary>
         Friend Shared ReadOnly Property RpcMultiValueStringSeparator() As String
             Get
@@ -76,7 +76,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to RpcMultiValueStringSeparatorWithSpace.
+        '''  Looks up a localized string similar to ;#.
         '''</summary>
         Friend Shared ReadOnly Property RpcMultiValueStringSeparatorWithSpace() As String
             Get

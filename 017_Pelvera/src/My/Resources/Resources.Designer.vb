@@ -396,7 +396,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to JetFormat_None.
+        '''  Looks up a localized string similar to ,.
         '''</summary>
         Friend ReadOnly Property JetFormat_None() As String
             Get
@@ -405,7 +405,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to JetFormat_Semicolon.
+        '''  Looks up a localized string similar to ;.
         '''</summary>
         Friend ReadOnly Property JetFormat_Semicolon() As String
             Get
