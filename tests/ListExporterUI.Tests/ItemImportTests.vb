@@ -282,6 +282,49 @@ Public Class ItemImportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The items editor's list of a site list (the tree's folder pass and, on a 2007 or later site, its files pass):
+    ''' a list of 3 items shows 3 rows, each item once.
+    ''' </summary>
+    <Fact>
+    Public Sub SelectingAListShowsEachOfItsItemsOnce()
+        Using context As New Microsoft.SharePoint.Client.ClientContext(_siteUrl)
+            SiteStore.CreateList(SiteStore.EnsureWeb(_siteUrl, "Source", "TEST\admin"), "Tasks", 100).Save()
+            For Each title As String In {"One", "Two", "Three"}
+                Dim item As Microsoft.SharePoint.Client.ListItem = context.Web.Lists.GetByTitle("Tasks").AddItem(New Microsoft.SharePoint.Client.ListItemCreationInformation())
+                item("Title") = title
+                item.Update()
+            Next
+            context.ExecuteQuery()
+        End Using
+        Dim task As New TaskSettings()
+        task.SourceSite.URL = _siteUrl
+        Dim web As SPWeb = ConnectWeb(_siteUrl)
+        Dim rows As New List(Of String)
+        Using editor As New ItemImport.ItemImportForm(), user As New Timer With {.Interval = 200}
+            editor.TaskSettings = task
+            editor.SourceWeb = web
+            editor.SourceTreeView.SetRequestManager(web.RequestManager)
+            Dim until As DateTime = DateTime.Now.AddSeconds(60)
+            AddHandler user.Tick, Sub()
+                                      If DateTime.Now < until AndAlso (Not editor.Visible OrElse Application.OpenForms.Count > 1 OrElse FindNode(editor.SourceTreeView.Nodes, "Tasks") Is Nothing) Then Return
+                                      user.Stop()
+                                      Try
+                                          editor.SourceTreeView.SelectedNode = FindNode(editor.SourceTreeView.Nodes, "Tasks")
+                                          ' The user waits until the status dialog of the list's load has closed.
+                                          WaitFor(Function() Application.OpenForms.Count = 1 AndAlso editor.SourceListView.Items.Count >= 3)
+                                          rows.AddRange(editor.SourceListView.Items.Cast(Of ListViewItem)().Select(Function(i) DirectCast(i.Tag, Pelvera.SharePoint.Remoting.UI.SPTreeNode).AbsoluteUrl))
+                                      Finally
+                                          editor.Cancel_Button.PerformClick()
+                                      End Try
+                                  End Sub
+            user.Start()
+            editor.ShowDialog()
+        End Using
+        Assert.Equal(3, rows.Count)
+        Assert.Equal(3, rows.Distinct().Count())
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         _server.Dispose()
         Pelvera.Windows.Application.Logging.ErrorLog.CloseErrorLogWriter(Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter)

@@ -14,8 +14,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' Collects the items of a list folder (request.RelativeUrl, relative to the list root, to the
         ''' web or server-relative) and hands each to the request: as a ListItemRequestResult, or, with
         ''' withXmlResult, as a ListItemRequestResultEx holding an ows_ row (but to the object search of a
-        ''' 2010 or later web). Folders are reported with includeFolders or withXmlResult; with
-        ''' CollectFolderOnly the files go to OnIgnore.
+        ''' 2010 or later web). With includeFolders only the folders are reported (the folder pass, that
+        ''' the tree follows with a files-only pass), without it only the files, with withXmlResult both;
+        ''' with CollectFolderOnly the files go to OnIgnore.
         ''' </summary>
         Friend Sub CollectListItems(ByVal request As IListItemCollectRequest, ByVal includeFolders As Boolean, ByVal recursive As Boolean, ByVal withXmlResult As Boolean)
             Dim state As ListItemCollectState = ListItemCollectState.EndByComplete
@@ -69,7 +70,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Dim values As Dictionary(Of String, Object) = item.FieldValues
                     Dim isFolder As Boolean = item.FileSystemObjectType = FileSystemObjectType.Folder
                     ' The object search (the XML rows) tells a folder from a file itself.
-                    If isFolder AndAlso Not includeFolders AndAlso Not withXmlResult Then Continue For
+                    If isFolder <> includeFolders AndAlso Not withXmlResult Then Continue For
 
                     Dim result As RequestResult
                     If xmlRows Then
