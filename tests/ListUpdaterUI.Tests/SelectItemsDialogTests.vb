@@ -137,4 +137,38 @@ Public Class SelectItemsDialogTests
                       "Updater"}, seen)
     End Sub
 
+    ''' <summary>
+    ''' Three items to update (put into the task's item table as 023's UpdateItemsDataFile.Add puts them: Add itself needs
+    ''' the primary key that a hidden task type decides, README); the four Move buttons (Top, Up, Down, Last) follow the
+    ''' update grid's selected row: the first row can go down only, the last up only, a middle row both ways. (The designer
+    ''' keeps their panel hidden, README: the state is read from the buttons.)
+    ''' </summary>
+    <Fact>
+    Public Sub MoveButtonsFollowTheSelectedRowOfTheUpdateGrid()
+        Dim task As TaskSettings = TaskSettings.CreateInstance("", "AllListUpdatingTask")
+        task.TaskName = "PickItems"
+        task.DestinationSite.URL = _siteUrl
+        For n As Integer = 1 To 3
+            task.UpdateItems.ContentTable.Rows.Add(n, _siteUrl & "/Shared Documents/" & n & ".txt", n & ".txt", "Update")
+        Next
+        Dim seen As New List(Of String)
+        Using dialog As New SelectItemsDialog()
+            dialog.Tasksettings = task
+            dialog.Show()
+            Dim grid As DataGridView = dialog.UpdateItemsGrid
+            WaitFor(Function() grid.Rows.Count = 3)
+            Dim moves As Func(Of String) = Function() If(grid.CurrentRow Is Nothing, -1, grid.CurrentRow.Index) & ":" & String.Join(",", {dialog.MoveTopButton, dialog.MoveUpButton, dialog.MoveDownButton, dialog.MoveLastButton}.Select(Function(b) b.Enabled))
+            ' The user clicks a row (its first cell).
+            Dim click As Action(Of Integer) = Sub(index) grid.CurrentCell = grid.Rows(index).Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
+            click(0)
+            seen.Add(moves())
+            click(2)
+            seen.Add(moves())
+            click(1)
+            seen.Add(moves())
+            dialog.Close()
+        End Using
+        Assert.Equal({"0:False,False,True,True", "2:True,True,False,False", "1:True,True,True,True"}, seen)
+    End Sub
+
 End Class

@@ -308,6 +308,7 @@ Namespace Pelvera.Dockit.AllList.UIManagement.Dialogs
 
         Private Sub UpdateItemsGrid_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles UpdateItemsGrid.SelectionChanged
             ShowItemCount()
+            EnableNavigationButtons()
         End Sub
 
         Private Sub UpToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles UpToolStripButton.Click

@@ -137,7 +137,14 @@ Partial Public Class SelectItemsDialog
 
 #Region "Dialog Navigation Event Handlers"
     Private Sub EnableNavigationButtons()
-
+        ' The Move buttons order the update grid's rows (the page they stand on): Top and Up need a row
+        ' above the current one, Down and Last a row below it; with no current row all four are off.
+        Dim currentRow As DataGridViewRow = UpdateItemsGrid.CurrentRow
+        Dim index As Integer = If(currentRow Is Nothing, -1, currentRow.Index)
+        MoveTopButton.Enabled = index > 0
+        MoveUpButton.Enabled = index > 0
+        MoveDownButton.Enabled = index >= 0 AndAlso index < UpdateItemsGrid.Rows.Count - 1
+        MoveLastButton.Enabled = MoveDownButton.Enabled
     End Sub
 
 #End Region
