@@ -81,7 +81,7 @@ Public Class FoundationTests
     End Sub
 
     <Fact>
-    Public Sub GetCSVMetadataTable_IntoCallersTable_FillsShortRowsFromTheFirstColumn()
+    Public Sub GetCSVMetadataTable_IntoCallersTable_FillsShortRowsFromTheSecondColumn()
         Dim csv As String = Path.Combine(_folder, "short.csv")
         File.WriteAllText(csv, "Name,Title,Tags" & Environment.NewLine & "a.txt,First" & Environment.NewLine & "b.txt,Second,x")
         Dim table As New DataTable()
@@ -90,8 +90,9 @@ Public Class FoundationTests
         TextReader.GetCSVMetadataTable(csv, ",", table, message)
 
         Assert.Equal(2, table.Rows.Count)
-        Assert.Equal("a.txt", table.Rows(0)("Name"))
-        Assert.Equal("First", table.Rows(0)("Title"))
+        Assert.Equal(DBNull.Value, table.Rows(0)("Name"))
+        Assert.Equal("a.txt", table.Rows(0)("Title"))
+        Assert.Equal("First", table.Rows(0)("Tags"))
         Assert.Equal("x", table.Rows(1)("Tags"))
     End Sub
 

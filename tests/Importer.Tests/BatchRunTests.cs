@@ -58,6 +58,7 @@ namespace Importer.Tests
             Assert.Equal(ImporterSite.LibraryTitle + "/plan.txt", (string)row["DestinationPath"]);
             Assert.True(DateTime.TryParse((string)row["LoggingTime"], out _));
             Assert.True(int.TryParse((string)row["SN"], out _));
+            Assert.Equal("FileVersion", row.Table.Columns[row.Table.Columns.Count - 1].ColumnName);
         }
     }
 }

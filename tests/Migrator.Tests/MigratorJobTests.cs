@@ -114,6 +114,32 @@ namespace Migrator.Tests
             }
         }
 
+        // A reopened task's items, read whole as 039's items dialog binds them: each saved row comes back, its ID
+        // column left for the table to number (the file holds no ID).
+        [Fact]
+        public void ReopenedTaskReadsBackEachOfItsItemsWhole()
+        {
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", folder);
+            try
+            {
+                TaskSettings settings = TaskSettings.CreateInstance("Whole", XPlicaTaskType.ExportOperationViaCSV);
+                Assert.True(settings.Save(true, true, false));
+                foreach (string list in new[] { "Docs", "Tasks", "Links" })
+                    settings.ExportItems.Add("http://127.0.0.1:8080/sites/a/" + list, "http://127.0.0.1:8080/sites/b/" + list, list,
+                        "http://127.0.0.1:8080/sites/a/" + list, "File", "", 1, false, false, false, "SelectedItems", 101, "", false, "", "", "", "",
+                        false, false, "", "", "");
+                settings.ExportItems.Save();
+
+                DataTable items = TaskSettings.GetTaskLevelSetting("Whole", XPlicaTaskType.ExportOperationViaCSV).ExportItems.ContentTable;
+
+                Assert.Equal(new[] { "Docs", "Tasks", "Links" }, items.Rows.Cast<DataRow>().Select(r => (string)r[ExportTable.SourceTitle]).ToArray());
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", null);
+            }
+        }
+
         // The evaluation gate of the run loops: an evaluation edition whose export allowance can't be read has none left.
         [Fact]
         public void EvaluationEditionWithoutAllowanceIsOutsideTheLimit()

@@ -239,12 +239,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 StringFormat.DoubleQuotes("Result") + _textDelimiter +
                                 StringFormat.DoubleQuotes("Remarks") + _textDelimiter +
                                 StringFormat.DoubleQuotes("Status") + _textDelimiter +
-                                StringFormat.DoubleQuotes("Info");
+                                StringFormat.DoubleQuotes("Info") + _textDelimiter +
+                                StringFormat.DoubleQuotes("FileVersion");
                 _activityLogWriter = new StreamWriter(activityLogPath + ActivityLogFile, false, Encoding.Unicode);
                 _activityLogWriter.WriteLine(header);
                 _activityLogWriter.Flush();
                 _errorActivityLogWriter = new StreamWriter(activityLogPath + ErrorActivityLogFile, false, Encoding.Unicode);
-                _errorActivityLogWriter.WriteLine(header + _textDelimiter + StringFormat.DoubleQuotes("FileVersion"));
+                _errorActivityLogWriter.WriteLine(header);
                 _errorActivityLogWriter.Flush();
                 success = true;
             }

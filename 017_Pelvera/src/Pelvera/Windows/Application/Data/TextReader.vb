@@ -265,12 +265,13 @@ Public Class TextReader
                             If ExtractedMetadataTable.Columns.Count = fieldValues.Count() Then
                                 ExtractedMetadataTable.Rows.Add(fieldValues)
                             Else
-                                Dim cellCounter As Integer = 0
+                                Dim cellCounter As Integer = 1
                                 Dim extractedTableRow As DataRow = ExtractedMetadataTable.NewRow()
 
                                 For Each header As String In fieldValues
-                                    ' Fields are written from the first column on. Fields beyond
-                                    ' the last column make the indexer throw into the Catch.
+                                    ' Fields are written from column index 1, so column 0 stays
+                                    ' null. Fields beyond the last column make the indexer throw
+                                    ' into the Catch.
                                     extractedTableRow(cellCounter) = header
                                     cellCounter += 1
                                 Next
@@ -295,7 +296,7 @@ Public Class TextReader
                     If ExtractedMetadataTable.Columns.Count = remainingFields.Count() Then
                         ExtractedMetadataTable.Rows.Add(remainingFields)
                     Else
-                        Dim cellCounter As Integer = 0
+                        Dim cellCounter As Integer = 1
                         Dim extractedTableRow As DataRow = ExtractedMetadataTable.NewRow()
 
                         For Each header As String In remainingFields
