@@ -88,4 +88,29 @@ Public Class WindowDialogsTests
         End Using
     End Sub
 
+    ''' <summary>Issue 44: selecting a run reads its user from the grid's SourceUserColumn and its log path from the row,
+    ''' the path Open Log Folder starts.</summary>
+    <Fact>
+    Public Sub SelectingARunReadsItsUserAndLogPath()
+        Using window As New App.TaskTree.MainForm()
+            Dim grid As DataGridView = window.TaskHistoryGridView
+            Dim handle As IntPtr = grid.Handle
+            grid.Rows.Add("10:00", "10:05", "0:05", "first", False, "alice")
+            grid.Rows.Add("11:00", "11:05", "0:05", "second", False, "bob")
+            grid.Rows(0).Tag = "/logs/run1"
+            grid.Rows(1).Tag = "/logs/run2"
+            grid.CurrentCell = grid.Rows(1).Cells(0)
+            Assert.Equal("bob", window.SourceDomainUserName)
+            Assert.Equal("/logs/run2", window.ActivityLogPath)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WebSingleSignonDashboardOpensTheSiteSignInDashboard()
+        Using window As New App.TaskTree.MainForm()
+            TaskManagerDialogTests.ClickAndAnswer(Of SharePointConnection.SsoDashboardForm)(window.WebSingleSignonDashboardToolStripMenuItem,
+                Sub(dashboard) dashboard.Close())
+        End Using
+    End Sub
+
 End Class

@@ -155,6 +155,14 @@ Namespace TaskTree
             If TaskHistoryGridView.CurrentRow IsNot Nothing Then Process.Start(ActivityLogPath)
         End Sub
 
+        ''' <summary>Tools › web single sign-on dashboard opens the site sign-in dashboard (027's SsoDashboardForm, which
+        ''' starts its companion program), as the viewers of 022, 027 and 039 open it.</summary>
+        Private Sub ShowWebSsoDashboard(ByVal sender As Object, ByVal e As EventArgs) Handles WebSingleSignonDashboardToolStripMenuItem.Click
+            Using dashboard As New Pelvera.Dockit.UIManagement.Dialogs.WebSsoDashboardDialog(String.Empty)
+                dashboard.ShowDialog(Me)
+            End Using
+        End Sub
+
         ''' <summary>A task-state menu item sets the state shown for the selected task.</summary>
         Private Sub OnTaskStateMenuItemClick(ByVal sender As Object, ByVal e As EventArgs)
             Dim item As ToolStripMenuItem = CType(sender, ToolStripMenuItem)

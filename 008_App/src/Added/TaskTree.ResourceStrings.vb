@@ -563,7 +563,7 @@ Namespace TaskTree
             Return NameOf(UserFormat)
         End Function
         Public Shared Function UserNameColumn() As String
-            Return NameOf(UserNameColumn)
+            Return "SourceUserColumn" ' data: the history grid's column name (MainForm.Designer.vb)
         End Function
         Public Shared Function UserType() As String
             Return NameOf(UserType)
