@@ -88,6 +88,50 @@ namespace ListExporter.Tests
             Assert.Equal(2, settings.ExportItems.GetTotalRowCount());
         }
 
+        // Job 3's run as 008's runner starts it (TaskRunCommand.Run: the engine on the task's site, the run's folder,
+        // RunTask): each row of the task's workbook is taken to the server (the engine shows its busy marquee as it
+        // connects), none skipped on the way.
+        [Fact]
+        public void BatchRun_TakesEachRowOfItsWorkbookToTheServer()
+        {
+            string file = WriteWorkbook("Lists",
+                new[] { StringTable.Њ(), StringTable.Ќ() },
+                new[] { "http://127.0.0.1:1/sites/test/Lists/Tasks", "Tasks" },
+                new[] { "http://127.0.0.1:1/sites/test/Shared Documents", "Documents" });
+            string tasksRoot = Pelvera.SPListX.TaskBase.TasksRoot;
+            string dataRoot = Environment.GetEnvironmentVariable("PELVERA_DATA_ROOT");
+            Pelvera.SPListX.TaskBase.TasksRoot = Path.Combine(folder, "Tasks");
+            Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", Path.Combine(folder, "Data"));
+            try
+            {
+                TaskSettings settings = TaskSettings.CreateTaskSettings(string.Empty, StringTable.ReadStringAt2470Len8());
+                settings.SetTaskName("batch-run");
+                settings.SourceSite.URL = "http://127.0.0.1:1/sites/test";
+                settings.BatchOptions.BatchFileName = file;
+                settings.BatchOptions.BatchSheetName = "Lists";
+                Assert.True(settings.Save());
+                App.Core.ITaskRunner engine = new ListExport.ListExporter(settings.SourceSite.URL, settings.SourceSite.URL, string.Empty,
+                    System.Net.CredentialCache.DefaultCredentials, settings.SourceSite.AuthenticationMode, false, false, string.Empty);
+                int connecting = 0;
+                engine.TaskRunnerEventSource.MessageReceived += (sender, e) => { };
+                engine.TaskRunnerEventSource.PairReceived += (sender, e) => { };
+                engine.TaskRunnerEventSource.FlagChanged += (sender, canCancel) => { };
+                engine.TaskRunnerEventSource.LoadedChanged += (sender, busy) => { if (busy) connecting++; };
+                Assert.True(engine.CreateTaskActivityPersistance(Path.Combine(folder, "Run")));
+                bool isScheduledRun = false;
+
+                engine.RunTask("batch-run", ref isScheduledRun);
+                engine.CloseTaskActivityPersistance();
+
+                Assert.Equal(2, connecting);
+            }
+            finally
+            {
+                Pelvera.SPListX.TaskBase.TasksRoot = tasksRoot;
+                Environment.SetEnvironmentVariable("PELVERA_DATA_ROOT", dataRoot);
+            }
+        }
+
         [Fact]
         public void WorkbookWithoutTheListColumn_IsRefused()
         {
