@@ -336,9 +336,8 @@ namespace App.IO
 					}
 					FileSystemHelper.parentDirectoryCreated = true;
 				}
-				// This runs without an existence check, so an existing leaf is reported as a
-				// native failure and throws.
-				if (!global::g.NativeMethods.lDpGfZ(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
+				// The leaf is created only when it does not already exist.
+				if (!FileSystemHelper.DirectoryExists(LongPath) && !global::g.NativeMethods.lDpGfZ(LongPathNative.ToExtendedPath(LongPath), IntPtr.Zero))
 				{
 					try
 					{
