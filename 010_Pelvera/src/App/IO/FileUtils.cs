@@ -105,10 +105,9 @@ namespace App.IO
                 else
                 {
                     FileName = FilePath.Substring(FilePath.LastIndexOf('\\') + 1);
-                    // A name with no dot makes LastIndexOf return -1, so Substring throws, the
-                    // error is logged and an empty string is returned; for "a\b.c.txt" the result
+                    // A name with no dot is returned whole; for "a\b.c.txt" the result
                     // is "b.c".
-                    FileName = FileName.Substring(0, FileName.LastIndexOf('.'));
+                    FileName = FileName.LastIndexOf('.') >= 0 ? FileName.Substring(0, FileName.LastIndexOf('.')) : FileName;
                 }
             }
             catch (Exception)
