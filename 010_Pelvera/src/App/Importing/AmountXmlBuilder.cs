@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Xml.Linq;
 using Export.Data;
@@ -86,15 +87,15 @@ namespace App.Importing
                     XElement _record = _matches.First();
                     // The target attribute must exist and hold a number, or the adjustment is
                     // logged and skipped.
-                    _attributeValue = double.Parse(_record.Attribute(attributeName).Value);
+                    _attributeValue = double.Parse(_record.Attribute(attributeName).Value, CultureInfo.InvariantCulture);
                     if (isPrimary)
                     {
-                        _remainingAmount = double.Parse(_record.Attribute(ImportMessages.RemainingAmountAttribute).Value);
-                        _remaining = double.Parse(_record.Attribute(ImportMessages.RemainingAttribute).Value);
+                        _remainingAmount = double.Parse(_record.Attribute(ImportMessages.RemainingAmountAttribute).Value, CultureInfo.InvariantCulture);
+                        _remaining = double.Parse(_record.Attribute(ImportMessages.RemainingAttribute).Value, CultureInfo.InvariantCulture);
                     }
                     else
                     {
-                        _remaining = double.Parse(_record.Attribute(ImportMessages.SecondaryRemainingAttribute).Value);
+                        _remaining = double.Parse(_record.Attribute(ImportMessages.SecondaryRemainingAttribute).Value, CultureInfo.InvariantCulture);
                     }
                     _remaining -= amount;
                     _attributeValue += amount;
@@ -111,7 +112,7 @@ namespace App.Importing
                         string _totalAttribute = string.Equals(attributeName, ImportMessages.ConsumedAttribute, StringComparison.InvariantCultureIgnoreCase)
                             ? ImportMessages.ConsumedAmountAttribute
                             : ImportMessages.UsedAmountAttribute;
-                        _total = double.Parse(_record.Attribute(_totalAttribute).Value);
+                        _total = double.Parse(_record.Attribute(_totalAttribute).Value, CultureInfo.InvariantCulture);
                         _total += secondaryAmount;
                         _record.SetAttributeValue(_totalAttribute, _total);
                     }
@@ -145,9 +146,9 @@ namespace App.Importing
                 if (_matches.Count() > 0)
                 {
                     XElement _record = _matches.First();
-                    _attributeValue = double.Parse(_record.Attribute(attributeName).Value);
-                    _remaining = double.Parse(_record.Attribute(ImportMessages.RemainingAttribute).Value);
-                    _remainingAmount = double.Parse(_record.Attribute(ImportMessages.RemainingAmountAttribute).Value);
+                    _attributeValue = double.Parse(_record.Attribute(attributeName).Value, CultureInfo.InvariantCulture);
+                    _remaining = double.Parse(_record.Attribute(ImportMessages.RemainingAttribute).Value, CultureInfo.InvariantCulture);
+                    _remainingAmount = double.Parse(_record.Attribute(ImportMessages.RemainingAmountAttribute).Value, CultureInfo.InvariantCulture);
                     _remaining -= amount;
                     _attributeValue += amount;
                     _remainingAmount -= secondaryAmount;
@@ -157,7 +158,7 @@ namespace App.Importing
                     string _totalAttribute = string.Equals(attributeName, ImportMessages.ConsumedAttribute, StringComparison.InvariantCultureIgnoreCase)
                         ? ImportMessages.ConsumedAmountAttribute
                         : ImportMessages.UsedAmountAttribute;
-                    _total = double.Parse(_record.Attribute(_totalAttribute).Value);
+                    _total = double.Parse(_record.Attribute(_totalAttribute).Value, CultureInfo.InvariantCulture);
                     _total += secondaryAmount;
                     _record.SetAttributeValue(_totalAttribute, _total);
                     _record.SetAttributeValue(ImportMessages.RemainingAttribute, _remaining);
@@ -165,8 +166,8 @@ namespace App.Importing
 
                     // The secondary move reuses the same locals, so the primary values must
                     // already be written above.
-                    _attributeValue = double.Parse(_record.Attribute(secondaryAttributeName).Value);
-                    _remaining = double.Parse(_record.Attribute(ImportMessages.SecondaryRemainingAttribute).Value);
+                    _attributeValue = double.Parse(_record.Attribute(secondaryAttributeName).Value, CultureInfo.InvariantCulture);
+                    _remaining = double.Parse(_record.Attribute(ImportMessages.SecondaryRemainingAttribute).Value, CultureInfo.InvariantCulture);
                     _remaining -= secondaryValue;
                     _attributeValue += secondaryValue;
                     _record.SetAttributeValue(secondaryAttributeName, _attributeValue);
