@@ -62,8 +62,8 @@ namespace App.Importing
                 oList = oListItem.ParentList;
                 spContext.Load(oListItem);
                 // Versioning is turned off so that permission changes do not create new versions.
-                // ApplyRoleAssignments restores it, but only when at least one user gets bindings.
-                // Otherwise versioning stays off after this method.
+                // ApplyRoleAssignments restores it when at least one user gets bindings.
+                // Otherwise it is restored after the mapping loop.
                 oList.EnableVersioning = false;
                 oList.Update();
                 spContext.ExecuteQuery();
@@ -182,6 +182,13 @@ namespace App.Importing
                 if (CollectionUserRoles.Count > 0)
                 {
                     ApplyRoleAssignments(SharePointWeb, oListItem, CollectionUserRoles, isGetFileByURL, ref _error);
+                }
+                else
+                {
+                    oList.EnableVersioning = objDestinationLibrary.IsVersioningEnabled();
+                    oList.EnableMinorVersions = objDestinationLibrary.IsMinorVersionsEnabled();
+                    oList.Update();
+                    spContext.ExecuteQuery();
                 }
 
             }
@@ -321,6 +328,13 @@ namespace App.Importing
                 if (CollectionUserRoles.Count > 0)
                 {
                     ApplyRoleAssignments(SharePointWeb, oListItem, CollectionUserRoles, true, ref error);
+                }
+                else
+                {
+                    oList.EnableVersioning = objDestinationLibrary.IsVersioningEnabled();
+                    oList.EnableMinorVersions = objDestinationLibrary.IsMinorVersionsEnabled();
+                    oList.Update();
+                    spContext.ExecuteQuery();
                 }
 
             }
