@@ -475,6 +475,7 @@ namespace App.Importing
                             // can be compared with the date tokens.
                             if (filterClause.EndsWith(ImportMessages.ClauseTerminator()))
                             {
+                                _shufInt = 1;
                                 fieldValue = filterClause.Substring(endIndex + 2, endPart - 1).Trim();
                                 while (fieldValue.EndsWith(ImportMessages.ClauseTerminator()))
                                 {
@@ -690,6 +691,7 @@ namespace App.Importing
                             String fieldValue;
                             if (filterClause.EndsWith(ImportMessages.ClauseTerminator()))
                             {
+                                _shufInt = 1;
                                 fieldValue = filterClause.Substring(endIndex + 2, endPart - 1).Trim();
                                 while (fieldValue.EndsWith(ImportMessages.ClauseTerminator()))
                                 {
