@@ -104,7 +104,7 @@ namespace App.Importing
                         }
                         if (File.Exists(ing.GetGroupMapFilePath()))
                         {
-                            File.Copy(ing.GetGroupMapFilePath(), Header + @"\" + "UserMapping.xml");
+                            File.Copy(ing.GetGroupMapFilePath(), Header + @"\" + "GroupMapping.xml");
                         }
                         if (File.Exists(ing.GetMetadataMappingFilePath()))
                         {
