@@ -105,7 +105,7 @@ namespace App.Importing
                             }
                             else if (fileProperty == PropertyType.FileProperty)
                             {
-                                now = DateTime.Parse(destinationValue, CultureInfo.InvariantCulture);
+                                now = DateTime.Parse(destinationValue, CultureInfo.CurrentCulture);
                             }
                             else if (fileProperty == PropertyType.MetaDataProperty)
                             {
@@ -461,14 +461,14 @@ namespace App.Importing
                                     if (_currentDate.Contains(ImportMessages.blv()))
                                     {
                                         _currentDate = this.GetPropertyValue(_currentDate.Substring(0, _currentDate.LastIndexOf('.')), ImportMessages.bka(), null, fPath);
-                                        currentDate = DateTime.Parse(_currentDate, CultureInfo.InvariantCulture);
+                                        currentDate = DateTime.Parse(_currentDate, CultureInfo.CurrentCulture);
                                     }
                                     else if (_currentDate.Contains(ImportMessages.blx()))
                                     {
                                         _currentDate = this.GetPropertyValue(_currentDate.Substring(0, _currentDate.LastIndexOf('.')), ImportMessages.bjv(), fieldProperties, fPath);
                                         // Uses the date format captured above. It is still empty
                                         // when the field name is not a known field.
-                                        if (string.Equals(dateTimeFormat, ImportMessages.bme(), StringComparison.InvariantCultureIgnoreCase))
+                                        if (string.IsNullOrEmpty(dateTimeFormat) || string.Equals(dateTimeFormat, ImportMessages.bme(), StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             currentDate = DateTime.Parse(_currentDate, CultureInfo.InvariantCulture);
                                         }
@@ -777,7 +777,7 @@ namespace App.Importing
                         else if (propertyKey == ImportMessages.bkn())
                         {
                             // Both date forms use the current culture's ToString output.
-                            // ApplyFunction later parses this text with the invariant culture.
+                            // ApplyFunction later parses this text with the current culture.
                             if (this.UseFullDateTime)
                             {
                                 destinationValue = File.GetCreationTime(columnName).ToString();
