@@ -99,9 +99,9 @@ namespace App.Importing
                 {
                     result = ImportMessages.DefaultReportName();
                 }
-                // OpenOrCreate does not truncate. If the new content is shorter than an existing
-                // file, the old bytes past its end remain.
-                using (FileStream fileStream = new FileStream(exportTermsXmlPath, System.IO.FileMode.OpenOrCreate))
+                // Create truncates an existing file, so no bytes from an earlier report remain
+                // past the end of the new content.
+                using (FileStream fileStream = new FileStream(exportTermsXmlPath, System.IO.FileMode.Create))
                 {
                     using (StreamWriter streamWriter = new StreamWriter(fileStream, System.Text.Encoding.Unicode))
                     {
@@ -531,7 +531,7 @@ namespace App.Importing
                                             {
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.LogTextForMethodException(), ImportMessages.ProcessMoveProcessLogFileError(), ImportMessages.MoveFilesInLogFileCreationError(), exc.Message);
                                             }
-                                            if (recordCollections.Count() > 0 && MoveEntry(recordCollections, iDocumentLibraryID, szFileInfo, szQualifedFilePath, true))
+                                            if (recordCollections != null && recordCollections.Count() > 0 && MoveEntry(recordCollections, iDocumentLibraryID, szFileInfo, szQualifedFilePath, true))
                                             {
                                                 try
                                                 {
@@ -720,7 +720,7 @@ namespace App.Importing
                     objOleDbCommand = new OleDbCommand(szSQLQuery, objOleDbConnection);
                     // The connection stays open for the reader's lifetime. The reader is closed
                     // later in CloseReader.
-                    _activityReader = objOleDbCommand.ExecuteReader();
+                    _activityReader = objOleDbCommand.ExecuteReader(CommandBehavior.CloseConnection);
                 }
             }
             catch (Exception exc)
