@@ -618,12 +618,11 @@ namespace App.Importing
 			}
 
 			/// <summary>
-			/// Returns true when at least one of the three flags matches, not only when all of them
-			/// match.
+			/// Returns true only when all three flags match.
 			/// </summary>
 			public bool IsSameVersioningAs(DocumentExporter.VersioningSettings other)
 			{
-				return this.enableVersioning == other.enableVersioning || this.enableMinorVersions == other.enableMinorVersions || this.enableModeration == other.enableModeration;
+				return this.enableVersioning == other.enableVersioning && this.enableMinorVersions == other.enableMinorVersions && this.enableModeration == other.enableModeration;
 			}
 		}
 
