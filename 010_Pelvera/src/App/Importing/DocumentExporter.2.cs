@@ -298,12 +298,11 @@ namespace App.Importing
                         string fileSizeM = FormatByteSize(_migratedFolderSize);
                         if ((_estimatedFolderCounter + _estimatedFileCounter) > 0)
                         {
-                            // Every term is an integer counter field, so the sum is divided in
-                            // integer arithmetic before the multiply by 100; the result is only 0
-                            // until the processed total reaches the estimate. For example, 50
-                            // processed of 200 estimated gives 50 / 200 = 0, then 0 * 100 = 0, not
+                            // Every term is an integer counter field, so the sum is converted to
+                            // double before the division and the multiply by 100. For example, 50
+                            // processed of 200 estimated gives 50 / 200 = 0.25, then 0.25 * 100 =
                             // 25.
-                            progressPercent = ((_fileMigrated + _failedFileCounter + _migratedFolderExceptLargeFolder_FileCounter + _fileExceedMaxSizeCounter + _largeFileCounter + _migratedFolderExceptMaxSizeFolder_FileCounter) / (_estimatedFolderCounter + _estimatedFileCounter)) * 100;
+                            progressPercent = ((double)(_fileMigrated + _failedFileCounter + _migratedFolderExceptLargeFolder_FileCounter + _fileExceedMaxSizeCounter + _largeFileCounter + _migratedFolderExceptMaxSizeFolder_FileCounter) / (double)(_estimatedFolderCounter + _estimatedFileCounter)) * 100;
                         }
                         else
                         {
