@@ -780,6 +780,8 @@ namespace App.Importing
                                            listField = _row.GetList().GetConnection().LookupTerm(_row.GetTermStoreId(), singleValue, new Guid(_row.GetTermSetId()));
                                            if (listField == null && TermStore != null && TermStore.IsAvailable)
                                            {
+                                               tmpValue = singleValue.Trim();
+                                               tmpValue = tmpValue.Substring(tmpValue.LastIndexOf(ImportMessages.TermPathSeparator()) + 1).Trim();
                                                TermDetails[] availableTerms = TermStore.GetMultipleTermDetailsFromTermNameUtilizingAvailability(_row.GetTable().GetListId(), _row.GetTermStoreId(), tmpValue, tempSize);
                                                TermDetails matchedTerm = null;
                                                if (availableTerms != null && availableTerms.Length > 0)
