@@ -213,11 +213,10 @@ namespace App.Importing
                                     try
                                     {
                                         identity.GetLastModified().ToString();
-                                        // The timestamp is round-tripped through its string form
-                                        // and then read as UTC. AssumeUniversal together with
-                                        // AdjustToUniversal keeps the result in UTC, with no local
-                                        // offset applied.
-                                        if (!DateTime.TryParse(file.GetTimeLastModified().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out modifiedDate))
+                                        // The timestamp is round-tripped through its invariant
+                                        // round-trip string form, which keeps any offset, and is
+                                        // then adjusted to UTC. A value with no offset is read as UTC.
+                                        if (!DateTime.TryParse(file.GetTimeLastModified().ToString("o", CultureInfo.InvariantCulture), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out modifiedDate))
                                         {
                                             // A parse failure is only logged here. No message is
                                             // set, so no fallback is tried, and modifiedDate is
