@@ -587,9 +587,9 @@ namespace App.Importing
                                         _FileIdentity.GetModifiedProperty().ToString();
                                         // The modified time is rendered as text and parsed with
                                         // the invariant culture. Text without a time zone is taken
-                                        // as UTC, and the result is kept in UTC. When TryParse
+                                        // as local time, and the result is kept in UTC. When TryParse
                                         // fails, it sets FoldModifiedDate to MinValue.
-                                        if (!(DateTime.TryParse(_ContentItem.GetModifiedTime().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out FoldModifiedDate)))
+                                        if (!(DateTime.TryParse(FormatModifiedTime(_ContentItem.GetModifiedTime()), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeLocal, out FoldModifiedDate)))
                                         {
                                             // A failed parse is only logged here. Result stays
                                             // empty, so no fallback is applied and MinValue is
@@ -670,6 +670,13 @@ namespace App.Importing
             return PropertiedValue;
         }
 
+
+        private static string FormatModifiedTime(object value)
+        {
+            if (value is DateTime)
+                return ((DateTime)value).ToString("o", CultureInfo.InvariantCulture);
+            return Convert.ToString(value, CultureInfo.InvariantCulture);
+        }
 
         /// <summary>
         /// Works out the folder creator. StatusCodeValue is the validation status returned by the
