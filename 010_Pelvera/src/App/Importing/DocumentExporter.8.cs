@@ -245,20 +245,20 @@ namespace App.Importing
 					}
 					else if (info.Priority == 20)
 					{
-						CountFolderItem(count, identity.GetName(), weight);
+						CountFolderItem(count, identity != null ? identity.GetName() : null, weight);
 					}
 					else
 					{
-						CountFileItem(count, identity.GetName(), weight);
+						CountFileItem(count, identity != null ? identity.GetName() : null, weight);
 					}
 				}
 
 				result.Retries = count;
 				result.Title = title;
 				// sources and entries are always non-null here unless the failure happened before
-				// they were created, in which case these calls throw from the finally block.
-				result.Sources = sources.ToArray();
-				result.Entries = entries.ToArray();
+				// they were created, in which case the result gets null for them.
+				result.Sources = sources != null ? sources.ToArray() : null;
+				result.Entries = entries != null ? entries.ToArray() : null;
 				result.Mappings = mappings;
 				result.Result = info;
 				result.Envelope = item;
@@ -489,8 +489,8 @@ namespace App.Importing
 				case BufferingSettings.CheckedOutUserOptions.Overwrite:
 					string publishUpdateError = string.Empty;
 
-					// Unlike the overwrite path above, this publish runs even in simulation.
-					if (TryPublishDocument(file, ref publishUpdateError))
+					// As in the overwrite path above, this publish is skipped in simulation.
+					if (isSimulation || TryPublishDocument(file, ref publishUpdateError))
 					{
 						info.Priority = 2;
 						info.Tag = isSimulation ? ImportMessages.WouldBeOverwrittenCheckedOutText() : ImportMessages.OverwrittenCheckedOutText();
@@ -506,7 +506,7 @@ namespace App.Importing
 					// Priority is set before the metadata call so it stays 3 on success and is
 					// replaced by -4 on failure.
 					info.Priority = 3;
-					string metadataError = SetDocumentMetadata(file, ExpandPathTokens(sources[7].Value.ToString(), false));
+					string metadataError = isSimulation ? string.Empty : SetDocumentMetadata(file, ExpandPathTokens(sources[7].Value.ToString(), false));
 
 					if (!string.IsNullOrEmpty(metadataError))
 					{
