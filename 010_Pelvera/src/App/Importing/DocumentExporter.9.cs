@@ -429,7 +429,7 @@ namespace App.Importing {
         /// <summary>
         /// Creates a file of the same name in the archive location resolved through termStore,
         /// copies the document's properties to it, and uploads the source bytes into it. Returns
-        /// false when no location or folder is found, or when the upload throws.
+        /// false when no location or folder is found, or when the upload fails.
         /// </summary>
         private bool TryCheckInDocument(ContentFile document, string sourceFilePath) {
             bool isCheckedIn = false;
@@ -468,7 +468,7 @@ namespace App.Importing {
                 // archiveFile stays null when the location is empty, the folder is not found, or
                 // setup throws. In each case the method returns false here.
                 if (archiveFile != null && !string.IsNullOrEmpty(archiveLocation)) {
-                    UploadFileToDocument(sourceFilePath, archiveFile);
+                    isCheckedIn = UploadFileToDocument(sourceFilePath, archiveFile);
                 }
                 else {
                     return false;
@@ -478,16 +478,15 @@ namespace App.Importing {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.LocalMigrationProcessUtil(), ImportMessages.ArchiveOperations(), ImportMessages.ArchiveLocationNotFound(), document.GetUrl(), uploadEx.Message);
                 return false;
             }
-            // isCheckedIn is never set to true in this method, so a completed archive upload also
-            // returns false.
+            // isCheckedIn is set to true only when the archive upload succeeds.
             return isCheckedIn;
         }
 
         /// <summary>
         /// Uploads a local file into an existing destination file and writes a report line for it.
-        /// Errors are reported in the line rather than thrown.
+        /// Errors are reported in the line rather than thrown; returns whether the upload succeeded.
         /// </summary>
-        private void UploadFileToDocument(string filePath, ContentFile destinationResult) {
+        private bool UploadFileToDocument(string filePath, ContentFile destinationResult) {
             #region --- Variables Initialization ---
             bool isUploadSucceeded = false;
             string uploadFileName = string.Empty;
@@ -593,6 +592,7 @@ namespace App.Importing {
                 fileStream.Dispose();
             }
             WriteEntryLine(retImportResult);
+            return isUploadSucceeded;
         }
 
         #region ---- GetBufferingOptionText ----
