@@ -490,8 +490,8 @@ namespace App.Importing
 				errorLog.Category = importError.Message;
 				WriteEntryLine(errorLog);
 				// identity can still be null here if the failure happened before it was assigned.
-				// In that case this line throws out of the catch block.
-				CountFileItem(folderLibIDAsFlId, identity.__na125081a0ea7a5c88b26f709(), timeUsed);
+				// In that case the file item is counted without a name.
+				CountFileItem(folderLibIDAsFlId, identity != null ? identity.__na125081a0ea7a5c88b26f709() : null, timeUsed);
 			}
 			if (Iok3gZ)
 			{
