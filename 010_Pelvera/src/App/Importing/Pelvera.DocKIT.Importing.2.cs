@@ -61,9 +61,9 @@ namespace App.Importing
             if (this.metadataService != null && this.metadataService.UpdatesSystemUsers)
             {
                 // The mapped user ids are tested against the not-found marker and against empty.
-                // When this passes, the metadata service is asked to write the created-by and
+                // When either one passes, the metadata service is asked to write the created-by and
                 // modified-by values.
-                if (!string.Equals(createdBy, ImportMessages.UserNotFoundId(), StringComparison.InvariantCultureIgnoreCase) || !string.IsNullOrEmpty(createdBy) || !string.Equals(modifiedBy, ImportMessages.UserNotFoundId(), StringComparison.InvariantCultureIgnoreCase) || !string.IsNullOrEmpty(modifiedBy))
+                if ((!string.Equals(createdBy, ImportMessages.UserNotFoundId(), StringComparison.InvariantCultureIgnoreCase) && !string.IsNullOrEmpty(createdBy)) || (!string.Equals(modifiedBy, ImportMessages.UserNotFoundId(), StringComparison.InvariantCultureIgnoreCase) && !string.IsNullOrEmpty(modifiedBy)))
                 {
                     if (this.importOptions != null)
                     {
