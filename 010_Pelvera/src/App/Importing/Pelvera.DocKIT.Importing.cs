@@ -130,7 +130,7 @@ namespace App.Importing
 
                             if (status == ImportMessages.UserNotFound() || status == ImportMessages.UserInvalid())
                             {
-                                if (importSettings.MetadataSettings.AlternateFolderCreatedByType == Controls.AlternatevlaueType.UseValue)
+                                if (importSettings.MetadataSettings.AlternateFolderModifiedByType == Controls.AlternatevlaueType.UseValue)
                                 {
                                     message = ImportMessages.AlternateUserPrefix() + Path + ImportMessages.AlternateUserSuffix();
                                     isAlternate = true;
