@@ -299,7 +299,7 @@ namespace App.Models {
         {
             get {
                 if (!__n454c6f140f66666ed64a6c90()) return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
-                QcuuO = Messages.ddn();
+                QcuuO = Messages.ddm();
 
                 if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
                     return Pelvera.Dockit.Importing.Model.FailSafeActionType.UseDefault;
@@ -515,7 +515,7 @@ namespace App.Models {
         public DocumentStatusOptions DocumentStatus
         {
             get {
-                if (!__n454c6f140f66666ed64a6c90()) return DocumentStatusOptions.CheckOut;
+                if (!__n454c6f140f66666ed64a6c90()) return DocumentStatusOptions.CheckIn;
                 QcuuO = Messages.dcq();
 
                 if (System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))
