@@ -464,6 +464,10 @@ namespace App.Models
                 {
                     batchTable = OpenXmlManager.GetExtractedMetadataTable(BatchFilePath, BatchFileArgument, 1, 1, ref errorMessage);
                     rowCount = OpenXmlManager.GetRowCount(BatchFilePath, BatchFileArgument, ref errorMessage);
+                    if (!string.IsNullOrEmpty(errorMessage) || batchTable == null)
+                    {
+                        throw new Exception(errorMessage);
+                    }
                 }
                 catch (Exception ex)
                 {
@@ -1764,11 +1768,8 @@ namespace App.Models
             else if (filePath.EndsWith(Messages.bsi(), StringComparison.InvariantCultureIgnoreCase))
             {
                 metadataTable.Rows.Clear();
-                // Excel start row. (0, n) passes 2 and (50, n) passes 51.
-                if (startIndex == 0)
-                {
-                    startIndex++;
-                }
+                // Excel start row. (0, n) passes 2 and (50, n) passes 52.
+                startIndex++;
                 if (startIndex == 1)
                 {
                     metadataTable.Columns.Clear();
