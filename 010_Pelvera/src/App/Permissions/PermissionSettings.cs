@@ -351,13 +351,13 @@ namespace App.Permissions
 				{
 					return false;
 				}
-				this.QcuuO = Resources.Messages.ddy();
+				this.QcuuO = Resources.Messages.dek();
 				return !DBNull.Value.Equals(this.__nbfcebf0c7665626a77e0be88[this.QcuuO]) && (bool)this.__nbfcebf0c7665626a77e0be88[this.QcuuO];
 			}
 			set
 			{
 				base.__n444fcef151d2d7ece3fc9587();
-				this.QcuuO = Resources.Messages.ddy();
+				this.QcuuO = Resources.Messages.dek();
 				if (!value)
 				{
 					this.__nbfcebf0c7665626a77e0be88[this.QcuuO] = DBNull.Value;
