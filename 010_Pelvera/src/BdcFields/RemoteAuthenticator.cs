@@ -550,6 +550,7 @@ namespace BdcFields
                 catch (Exception ex)
                 {
                     LogManager.GetLogWriter().WriteToLog(ResourceStrings.GeneralLogCategory(), ResourceStrings.MergeParseErrorFormat(), ex.Message);
+                    sResponse = "";
                 }
             }
 
@@ -1416,6 +1417,7 @@ namespace BdcFields
                 catch (Exception ex)
                 {
                     LogManager.GetLogWriter().WriteToLog(ResourceStrings.GeneralLogCategory(), ResourceStrings.MetadataParseErrorFormat(), ex.Message);
+                    Response = "";
                 }
             }
         }
@@ -1502,6 +1504,7 @@ namespace BdcFields
                 catch (Exception ex)
                 {
                     LogManager.GetLogWriter().WriteToLog(ResourceStrings.GeneralLogCategory(), ResourceStrings.ReturnValueParseErrorFormat(), ex.Message);
+                    Response = "";
                 }
             }
         }
@@ -1585,6 +1588,7 @@ namespace BdcFields
                 catch (Exception ex)
                 {
                     LogManager.GetLogWriter().WriteToLog(ResourceStrings.GeneralLogCategory(), ResourceStrings.MergeParseErrorFormat(), ex.Message);
+                    Response = "";
                 }
             }
         }
