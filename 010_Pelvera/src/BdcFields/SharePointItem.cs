@@ -1312,7 +1312,7 @@ namespace BdcFields
             if (value == null || value == string.Empty)
             {
                 value = field.ParentName;
-                if (field.Kind == ResourceStrings.asp())
+                if (field.Kind == ResourceStrings.asp() || field.Kind == ResourceStrings.asq() || field.Kind == ResourceStrings.asr())
                 {
                     valueType = 'S';
                 }
