@@ -65,6 +65,7 @@ namespace DocumentImport
                     try
                     {
                         field = null;
+                        mapping = null;
                         field = ColumnRegistry.ColumnFields[column];
                         // Columns without a registered field, or whose field is not a target
                         // field, are skipped.
@@ -126,17 +127,18 @@ namespace DocumentImport
                         }
                         remainder = string.Empty;
                         mappedValue = item.MapFieldValue(field, sourceValue, out remainder);
-                        // The block below runs when the first mapping produced a value or when the
-                        // source was empty. It does not run when a non-empty source failed to map.
-                        if (!string.IsNullOrEmpty(mappedValue) || string.IsNullOrEmpty(sourceValue))
+                        // The block below runs when the first mapping produced a value, when the
+                        // source was empty, or under the OnEmptyandError setting.
+                        if (!string.IsNullOrEmpty(mappedValue) || string.IsNullOrEmpty(sourceValue) || (ImportSettings.MappingColumns.DefaultType == AlternatevlaueType.OnEmptyandError))
                         {
                             if (mapping != null)
                             {
-                                // A column default replaces the source value only under the
-                                // OnEmpty or OnEmptyandError setting. A default equal to the
+                                // A column default replaces an empty source value under the
+                                // OnEmpty or OnEmptyandError setting, and a value that failed to
+                                // map under OnEmptyandError. A default equal to the
                                 // do-not-map marker leaves the source value and its mapping as
                                 // they were.
-                                if ((ImportSettings.MappingColumns.DefaultType == AlternatevlaueType.OnEmpty) || (ImportSettings.MappingColumns.DefaultType == AlternatevlaueType.OnEmptyandError))
+                                if ((string.IsNullOrEmpty(sourceValue) && ((ImportSettings.MappingColumns.DefaultType == AlternatevlaueType.OnEmpty) || (ImportSettings.MappingColumns.DefaultType == AlternatevlaueType.OnEmptyandError))) || (string.IsNullOrEmpty(mappedValue) && (ImportSettings.MappingColumns.DefaultType == AlternatevlaueType.OnEmptyandError)))
                                 {
                                     if (!string.Equals(mapping.DefaultValue, ResourceStrings.DoNotMapValue(), StringComparison.InvariantCultureIgnoreCase))
                                     {
@@ -476,6 +478,7 @@ namespace DocumentImport
                     try
                     {
                         field = null;
+                        mapping = null;
                         field = ColumnRegistry.ColumnFields[column];
                         if ((field == null) || !ColumnRegistry.TargetFields.Contains(field) || !this.ManagedMetadataColumns.Contains(column))
                         {
@@ -526,10 +529,9 @@ namespace DocumentImport
                         if (!string.IsNullOrEmpty(mappedValue) || string.IsNullOrEmpty(str))
                         {
                             // Unlike BuildColumnValues, the default applies only under OnEmpty and
-                            // not under OnEmptyandError. mapping is not reset per column, so a
-                            // column without its own match reuses the previous column's mapping
-                            // and default.
-                            if ((mapping != null) && (ImportSettings.MappingColumns.DefaultType == AlternatevlaueType.OnEmpty) && !string.Equals(mapping.DefaultValue, ResourceStrings.DoNotMapValue(), StringComparison.InvariantCultureIgnoreCase))
+                            // not under OnEmptyandError, and only to an empty value. mapping is
+                            // reset per column, so a column without its own match has no default.
+                            if ((mapping != null) && string.IsNullOrEmpty(str) && (ImportSettings.MappingColumns.DefaultType == AlternatevlaueType.OnEmpty) && !string.Equals(mapping.DefaultValue, ResourceStrings.DoNotMapValue(), StringComparison.InvariantCultureIgnoreCase))
                             {
                                 str = mapping.DefaultValue;
                                 mappedValue = item.MapFieldValue(field, str, out remainder);
