@@ -37,8 +37,8 @@ namespace DocumentImport
             // this value. It is appended once, after all columns are processed.
             string compareTotalExpression = string.Empty;
             string source = string.Empty;
-            // Declared outside the column loop, so a column with no custom-property mapping of its
-            // own still sees the mapping found for an earlier column.
+            // Declared outside the column loop and reset for each column, so a column with no
+            // custom-property mapping of its own has no mapping.
             MappingColumns mpcol = null;
             try
             {
@@ -48,6 +48,7 @@ namespace DocumentImport
                     try
                     {
                         field = null;
+                        mpcol = null;
                         field = ColumnRegistry.GetDocumentMappingColumnVsFieldInfo[DataColumn];
 
                         // Skips a column unless it has field info, is a metadata-only field and is
