@@ -69,17 +69,18 @@ namespace DocumentImport
                             {
                                 string error = string.Empty;
                                 field = ColumnRegistry.FieldsByName[column.Trim()];
+                                value = "";
                                 // With no readable summary, value is cleared. The default value,
                                 // if one is set, is then applied further down.
                                 if (hasSummary)
                                 {
                                     // A failure while reading a single property is only logged as
-                                    // a warning. value keeps whatever it held before, and the
+                                    // a warning. value stays empty, and the
                                     // column is still applied.
                                     try
                                     {
                                         // If source matches none of these names, value is not
-                                        // assigned here and keeps its previous contents.
+                                        // assigned here and stays empty.
                                         if (source == Resources.ResourceStrings.SummaryApplicationName())
                                         {
                                             value = properties.SummaryProperties.ApplicationName;
