@@ -784,12 +784,11 @@ namespace DocumentImport
                     intSummaryResult = intResultCode;
                     if (intResultCode < 0)
                     {
-                        // A negative code anywhere marks the overall result Incomplete. However, a
-                        // later non-negative entry sets it back to CompletedWithWarnings, so the
-                        // value reflects the last entry written.
+                        // A negative code anywhere marks the overall result Incomplete. A later
+                        // non-negative entry leaves it Incomplete.
                         impResultSummary = ExportResult.Incomplete;
                     }
-                    else
+                    else if (impResultSummary != ExportResult.Incomplete)
                     {
                         impResultSummary = ExportResult.CompletedWithWarnings;
                     }
