@@ -316,7 +316,7 @@ namespace DocumentImport
 			{
 				// The SOAP fault's detail is logged because it carries the server's explanation,
 				// which the plain message may not.
-				LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.blr(), Resources.ResourceStrings.cgr(), soapEx.Detail.Value);
+				LogManager.GetLogWriter().WriteToLog(Resources.ResourceStrings.blr(), Resources.ResourceStrings.cgr(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message);
 			}
 			catch (Exception ex)
 			{
