@@ -62,7 +62,7 @@ namespace DocumentImport
                             // is always at index 0 of the freshly loaded page.
                             if (isPreviewMode && selectType == ResourceStrings.EntireLibraryOption())
                             {
-                                dataRow = AppConfig2.LibraryQuery.dtaLibraryFiles.Rows[dataRowIndex];
+                                dataRow = AppConfig2.LibraryQuery.dtaLibraryFiles.Rows[dataRowIndexDocs];
                             }
                             else
                             {
@@ -462,6 +462,7 @@ namespace DocumentImport
                                         string url = cols[0].Trim();
                                         string underlyingURL = cols[1].Trim();
 
+                                        subLocationsList = new List<string>();
                                         subLocationsList.AddRange(underlyingURL.Split(new char[] { '|' }));
                                         lstMappedFolderLocationUsingCols.Add(url, subLocationsList);
                                     }
@@ -1140,6 +1141,7 @@ namespace DocumentImport
                                 resultCode = -3;
                                 errorOrWarningType = ResourceStrings.SourceNotFound();
                                 WriteMainLogEntry();
+                                continue;
                             }
                         }
                         else if (selectType == ResourceStrings.InspectUrlOption())
