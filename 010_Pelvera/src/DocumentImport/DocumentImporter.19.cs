@@ -118,7 +118,8 @@ namespace DocumentImport
                         // one of the four columns SetDateColumns fills. It is narrowed again after
                         // the loop.
                         bln_columnsMatchwithMetaDataOnly = true;
-                        // The counter is set once, before the loop, and only grows inside it.
+                        // The counter is set before the loop and reset for each entry that ends
+                        // with a closing brace.
                         zindexOfExtraBrace = 1;
                         foreach (string strfileNameColumnString in strCols)
                         {
@@ -139,6 +140,7 @@ namespace DocumentImport
                                 // is taken so that brace is left out of the value (17 instead of
                                 // 18 in the example above).
                                 strColumnValue = strfileNameColumnString.Substring(zindexEndBrace + 2, zrightNode - 1).Trim();
+                                zindexOfExtraBrace = 1;
                                 // Further trailing closing braces are removed one at a time by
                                 // shortening the taken length by the counter. The value is cut
                                 // again from the same start each time rather than trimmed in
