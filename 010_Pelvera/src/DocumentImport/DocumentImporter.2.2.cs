@@ -179,6 +179,7 @@ namespace DocumentImport
 
                     else
                     {
+                        CloseDocumentProperties(fileObject, string.Format(ConstantsUtility.ConnectorLogFileMapping, tabname, sourcefilepath));
                         WriteOLEDocumentVersionInformation = TryOpenOleDocument(sourcefilepath, tabname, ref fileObject);
                     }
                 }
