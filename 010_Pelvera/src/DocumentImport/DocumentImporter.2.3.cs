@@ -111,6 +111,7 @@ namespace DocumentImport
             catch (Exception ex)
             {
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.blr(), ResourceStrings.buc(), ex.Message);
+                return false;
             }
             finally
             {
