@@ -18,7 +18,7 @@ namespace DocumentImport
             int prevParentId = 0;
             try
             {
-                while (IsStopped && dataReader.Read())
+                while (!IsStopped && dataReader.Read())
                 {
                     try
                     {
@@ -33,7 +33,7 @@ namespace DocumentImport
                         }
                         if (prevParentId != parentId)
                         {
-                            prevParentId++;
+                            prevParentId = parentId;
                             idxRPath = GetParentPath(idxCSV);
                         }
                         if (!string.IsNullOrEmpty(idxRPath))
