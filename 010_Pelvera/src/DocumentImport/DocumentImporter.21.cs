@@ -381,9 +381,9 @@ namespace DocumentImport
 				success = false;
 				Logging.LogManager.GetLogWriter().WriteToLog(Res.LoadInformationImporterClass(), Res.CreateFolderPath(), ex.Message);
 			}
-			// Drops the leading separator added before the first segment. This throws if
-			// currentPath is empty, which happens when every segment renamed to empty.
-			relativePath = currentPath.Substring(1);
+			// Drops the leading separator added before the first segment. An empty currentPath,
+			// which happens when every segment renamed to empty, is returned as it is.
+			relativePath = currentPath.Length > 0 ? currentPath.Substring(1) : currentPath;
 			return success;
 		}
 		/// <summary>
@@ -418,10 +418,10 @@ namespace DocumentImport
 					if (pattern.Contains(Res.AllTextInBraces()))
 					{
 						remaining = pattern;
-						// The loop condition re-reads the remaining text and the step cuts pattern
-						// at the first '?'; it ends only when that prefix no longer holds the
+						// The loop condition re-reads the remaining text and the step cuts it
+						// at its first '?'; it ends only when that prefix no longer holds the
 						// token, and it throws if no '?' is present.
-						for (; remaining.Contains(Res.AllTextInBraces()); remaining = pattern.Substring(0, pattern.IndexOf('?')))
+						for (; remaining.Contains(Res.AllTextInBraces()); remaining = remaining.Substring(0, remaining.IndexOf('?')))
 						{
 							braceCount++;
 						}
