@@ -56,28 +56,28 @@ namespace DocumentImport
                     // the substring.
                     if (!string.IsNullOrEmpty(strColumnValue))
                     {
-                        metaName = strColumnValue.Substring(strColumnValue.IndexOf(charCountTo), strLength);
+                        metaName = strColumnValue.Substring(strColumnValue.IndexOf(charCountTo));
                     }
                 }
                 else if (Mname == ResourceStrings.bvn())
                 {
                     if (!string.IsNullOrEmpty(strColumnValue))
                     {
-                        metaName = strColumnValue.Substring(strColumnValue.IndexOf(charCountTo) - strLength + 1, strLength);
+                        metaName = strColumnValue.Substring(0, strColumnValue.IndexOf(charCountTo) + 1);
                     }
                 }
                 else if (Mname == ResourceStrings.bvo())
                 {
                     if (!string.IsNullOrEmpty(strColumnValue))
                     {
-                        metaName = strColumnValue.Substring(int.Parse(charCountTo), strLength);
+                        metaName = strColumnValue.Substring(int.Parse(charCountTo));
                     }
                 }
                 else if (Mname == ResourceStrings.bvp())
                 {
                     if (!string.IsNullOrEmpty(strColumnValue))
                     {
-                        metaName = strColumnValue.Substring(int.Parse(charCountTo) - strLength + 1, strLength);
+                        metaName = strColumnValue.Substring(0, int.Parse(charCountTo) + 1);
                     }
                 }
             }
@@ -289,12 +289,12 @@ namespace DocumentImport
                 }
                 if (!string.IsNullOrEmpty(strDayValue))
                 {
-                    // Values read from the file are always parsed with the invariant culture. Only
-                    // supplied values use the configured format.
+                    // Values read from the file are parsed with the current culture they are
+                    // formatted in. Only supplied values use the configured format.
                     if ((strDayValue != null) && (strDayValue.Contains(ResourceStrings.bvh())))
                     {
                         strDayValue = ReadDocumentProperty(strDayValue.Substring(0, strDayValue.LastIndexOf('.')), ResourceStrings.bvi(), null, FilePath);
-                        dtDay = DateTime.Parse(strDayValue, CultureInfo.InvariantCulture);
+                        dtDay = DateTime.Parse(strDayValue, CultureInfo.CurrentCulture);
                     }
                     if ((strDayValue != null) && (strDayValue.Contains(ResourceStrings.bvj())))
                     {
@@ -329,7 +329,7 @@ namespace DocumentImport
                     if ((strMonthValue != null) && (strMonthValue.Contains(ResourceStrings.bvh())))
                     {
                         strMonthValue = ReadDocumentProperty(strMonthValue.Substring(0, strMonthValue.LastIndexOf('.')), ResourceStrings.bvi(), null, FilePath);
-                        dtMonth = DateTime.Parse(strMonthValue, CultureInfo.InvariantCulture);
+                        dtMonth = DateTime.Parse(strMonthValue, CultureInfo.CurrentCulture);
                     }
                     if ((strMonthValue != null) && (strMonthValue.Contains(ResourceStrings.bvj())))
                     {
@@ -383,7 +383,7 @@ namespace DocumentImport
                     if (strTimeValue.Contains(ResourceStrings.bvh()))
                     {
                         strTimeValue = ReadDocumentProperty(strTimeValue.Substring(0, strTimeValue.LastIndexOf('.')), ResourceStrings.bvi(), null, FilePath);
-                        dtTime = DateTime.Parse(strTimeValue, CultureInfo.InvariantCulture);
+                        dtTime = DateTime.Parse(strTimeValue, CultureInfo.CurrentCulture);
                     }
                     if (strTimeValue.Contains(ResourceStrings.bvj()))
                     {
@@ -414,7 +414,7 @@ namespace DocumentImport
                     if (strYearValue.Contains(ResourceStrings.bvh()))
                     {
                         strYearValue = ReadDocumentProperty(strYearValue.Substring(0, strYearValue.LastIndexOf('.')), ResourceStrings.bvi(), null, FilePath);
-                        dtYear = DateTime.Parse(strYearValue, CultureInfo.InvariantCulture);
+                        dtYear = DateTime.Parse(strYearValue, CultureInfo.CurrentCulture);
                     }
                     if (strYearValue.Contains(ResourceStrings.bvj()))
                     {
@@ -448,7 +448,7 @@ namespace DocumentImport
                     if ((strFromValue != null) && (strFromValue.Contains(ResourceStrings.bvh())))
                     {
                         strFromValue = ReadDocumentProperty(strFromValue.Substring(0, strFromValue.LastIndexOf('.')), ResourceStrings.bvi(), null, FilePath);
-                        dtFrom = DateTime.Parse(strFromValue, CultureInfo.InvariantCulture);
+                        dtFrom = DateTime.Parse(strFromValue, CultureInfo.CurrentCulture);
                     }
                     if ((strFromValue != null) && (strFromValue.Contains(ResourceStrings.bvj())))
                     {
@@ -464,7 +464,7 @@ namespace DocumentImport
                     if ((strToValue != null) && (strToValue.Contains(ResourceStrings.bvh())))
                     {
                         strToValue = ReadDocumentProperty(strToValue.Substring(0, strToValue.LastIndexOf('.')), ResourceStrings.bvi(), null, FilePath);
-                        dtTo = DateTime.Parse(strToValue, CultureInfo.InvariantCulture);
+                        dtTo = DateTime.Parse(strToValue, CultureInfo.CurrentCulture);
                     }
                     if ((strToValue != null) && (strToValue.Contains(ResourceStrings.bvj())))
                     {
