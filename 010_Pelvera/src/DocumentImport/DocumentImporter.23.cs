@@ -756,11 +756,11 @@ namespace DocumentImport
             }
 
             /// <summary>
-            /// True when any one of the three flags is equal, not only when all three are.
+            /// True only when all three flags are equal.
             /// </summary>
             public bool MatchesSettings(VersioningSettings other)
             {
-                return enableVersioning == other.enableVersioning || enableMinorVersions == other.enableMinorVersions || enableModeration == other.enableModeration;
+                return enableVersioning == other.enableVersioning && enableMinorVersions == other.enableMinorVersions && enableModeration == other.enableModeration;
             }
         }
 
