@@ -247,8 +247,9 @@ namespace DocumentImport
 				{
 					if (!string.Equals(ImportSettings.MetadataSettings.AlternateFileContentType, Strings.NoAlternateValue(), StringComparison.InvariantCultureIgnoreCase))
 					{
-						strErrorMessage += ResolveFileItem(sourceFile, ImportSettings.MetadataSettings.AlternateFileContentType);
-						if (!string.IsNullOrEmpty(strErrorMessage))
+						string strAlternateContentTypeError = ResolveFileItem(sourceFile, ImportSettings.MetadataSettings.AlternateFileContentType);
+						strErrorMessage += strAlternateContentTypeError;
+						if (string.IsNullOrEmpty(strAlternateContentTypeError))
 						{
 							blnAlternateUsed = true;
 							strErrorMessage = strErrorMessage + Strings.AlternateValueUsed() + ImportSettings.MetadataSettings.AlternateFileContentType + Strings.MessageSuffix();
@@ -549,7 +550,7 @@ namespace DocumentImport
 				}
 			}
 
-			bool CBMANAGEDPROPERTYExists = true;
+			bool CBMANAGEDPROPERTYExists = false;
 			if (ImportSettings != null)
 			{
 				foreach (MappingColumns mc in ImportSettings.ColumnMapping.Columns)
@@ -585,13 +586,13 @@ namespace DocumentImport
 				strMetadataErrorMessage += checkValue3;
 				core_import_paeams = core_import_paeams ? true : CBMANAGEDPROPERTYWarning;
 				blnClientValidFile = blnClientValidFile || strMetadataErrorMessage != string.Empty;
-				// Summary and extended properties are read here, and date columns are set from the
-				// current dtCheck values. These values therefore come from before the date section
-				// below recomputes them.
-				ReadSummaryProperties(sourceFilterPath);
-				ReadExtendedProperties(sourceFilterPath);
-				SetDateColumns(dtCheckFileCreatedDate, dtCheckFileModifiedDate, dtCheckItemDate, strItemDateColumn, strItemDateValue, false);
 			}
+			// Summary and extended properties are read for every file, for the pre-mapping
+			// extraction, and date columns are set from the current dtCheck values. These values
+			// therefore come from before the date section below recomputes them.
+			ReadSummaryProperties(sourceFilterPath);
+			ReadExtendedProperties(sourceFilterPath);
+			SetDateColumns(dtCheckFileCreatedDate, dtCheckFileModifiedDate, dtCheckItemDate, strItemDateColumn, strItemDateValue, false);
 			// A non-empty metadata message is closed with the end marker, once, after all builders
 			// have run.
 			if (!string.IsNullOrEmpty(strMetadataErrorMessage))
@@ -799,7 +800,7 @@ namespace DocumentImport
 								strErrorFileCreatedDate = string.Concat(parameterArray3);
 							}
 
-							if (string.IsNullOrEmpty(strErrorFileCreatedDate))
+							if (dtCheckFileCreatedDate != DateTime.MinValue)
 							{
 								strErrorFileCreatedDate = strErrorFileCreatedDate + Strings.AlternateValueUsed() + ImportSettings.MetadataSettings.AlternateFileCreatedDate + Strings.MessageSuffix();
 								blnAlternateUsed = true;
@@ -1035,7 +1036,7 @@ namespace DocumentImport
 								strErrorFileModifiedDate = string.Concat(parameterArray3);
 							}
 
-							if (string.IsNullOrEmpty(strErrorFileModifiedDate))
+							if (dtCheckFileModifiedDate != DateTime.MinValue)
 							{
 								strErrorFileModifiedDate = strErrorFileModifiedDate + Strings.AlternateValueUsed() + ImportSettings.MetadataSettings.AlternateFileModifiedDate + Strings.MessageSuffix();
 								blnAlternateUsed = true;
@@ -1509,7 +1510,7 @@ namespace DocumentImport
 						{
 							blnChangeCreatedModifiedBy = blnChangeCreatedModifiedBy || tempUserError != string.Empty;
 						}
-						strUserErrorMessage = CombinePath(strCheckErrorMessage, tempUserError);
+						strUserErrorMessage = CombinePath(string.IsNullOrEmpty(strUserErrorMessage) ? strCheckErrorMessage : strUserErrorMessage, tempUserError);
 					}
 				}
 			}
