@@ -652,7 +652,7 @@ namespace DocumentImport
                             {
                                 createdBy = importSettings.MetadataSettings.AlternateFolderCreatedBy;
                                 resolveError = AppConfig.UserResolver.Resolve(createdBy, out createdById);
-                                if (!string.IsNullOrEmpty(resolveError))
+                                if (string.IsNullOrEmpty(resolveError))
                                 {
                                     createdByError += ResourceStrings.AlternateAppliedPrefix() + importSettings.MetadataSettings.AlternateFolderCreatedBy + ResourceStrings.AlternateAppliedSuffix();
                                     fallbackApplied = true;
@@ -847,7 +847,7 @@ namespace DocumentImport
                             {
                                 modifiedBy = importSettings.MetadataSettings.AlternateFolderModifiedBy;
                                 modifiedResolveError = AppConfig.UserResolver.Resolve(modifiedBy, out modifiedById);
-                                if (!string.IsNullOrEmpty(modifiedResolveError))
+                                if (string.IsNullOrEmpty(modifiedResolveError))
                                 {
                                     modifiedByError += ResourceStrings.AlternateAppliedPrefix() + importSettings.MetadataSettings.AlternateFolderModifiedBy + ResourceStrings.AlternateAppliedSuffix();
                                     fallbackApplied = true;
@@ -872,7 +872,7 @@ namespace DocumentImport
                                 mappedModifiedUser = string.Empty;
                                 foreach (Pelvera.DocKIT.Controls.MappingUsers userMapping in modifiedUsersList)
                                 {
-                                    if (string.Equals(userMapping.Source, modifiedBy, System.StringComparison.InvariantCultureIgnoreCase))
+                                    if (string.Equals(userMapping.Source, originalModifiedBy, System.StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         mappedModifiedUser = userMapping.Destination;
                                         break;
@@ -955,7 +955,7 @@ namespace DocumentImport
             // This block always runs without a source, or when a content type option is chosen.
             // All column value building below is nested inside it, so it is skipped when neither
             // applies.
-            if (importMode.EndsWith(ResourceStrings.ModeNoSource()) ||
+            if ((importMode != null && importMode.EndsWith(ResourceStrings.ModeNoSource())) ||
                 (importSettings != null &&
                  importSettings.MetadataSettings.FolderContentTypeOption != Pelvera.DocKIT.Controls.ContentTypeOptions.NoexistingSharePointcontenttypeisappliedtothesefolders))
             {
@@ -1025,11 +1025,15 @@ namespace DocumentImport
                         if (!string.Equals(importSettings.MetadataSettings.AlternateFolderContentType, ResourceStrings.NoAlternateValue(),
                                 System.StringComparison.InvariantCultureIgnoreCase))
                         {
-                            contentTypeResult += ResolveFolderItem(item, importSettings.MetadataSettings.AlternateFolderContentType);
-                            if (!string.IsNullOrEmpty(contentTypeResult))
+                            string alternateContentTypeResult = ResolveFolderItem(item, importSettings.MetadataSettings.AlternateFolderContentType);
+                            if (string.IsNullOrEmpty(alternateContentTypeResult))
                             {
                                 contentTypeResult += ResourceStrings.AlternateAppliedPrefix() + importSettings.MetadataSettings.AlternateFolderContentType + ResourceStrings.AlternateAppliedSuffix();
                                 fallbackApplied = true;
+                            }
+                            else
+                            {
+                                contentTypeResult += alternateContentTypeResult;
                             }
                         }
                         else
