@@ -38,6 +38,7 @@ namespace DocumentImport
                     try
                     {
                         objSPField = null;
+                        mappingColumns = null;
                         objSPField = ColumnRegistry.FieldsByColumn[targetDc];
                         if (objSPField == null || !ColumnRegistry.ImportFields.Contains(objSPField) || !mappedValueColumns.Contains(targetDc))
                             continue;
@@ -462,6 +463,7 @@ namespace DocumentImport
                     try
                     {
                         objSPField = null;
+                        mappingColumns = null;
                         objSPField = ColumnRegistry.FieldsByColumn[targetDc];
                         if (objSPField == null || !ColumnRegistry.ImportFields.Contains(objSPField) || !parameterColumns.Contains(targetDc))
                             continue;
@@ -520,9 +522,9 @@ namespace DocumentImport
                         if (string.IsNullOrEmpty(convertedValue) == false || string.IsNullOrEmpty(sourceColumnName))
                         {
                             // The users mapping here is read from the location held in
-                            // ImportSettings.MappingColumns.DefaultValue, and is not limited to
+                            // AppConfig2.NtfsOptions.UsersMappingFile, and is not limited to
                             // user field kinds.
-                            defaultUserOptions = PermissionsMappingSettings.ReadDefaultUsersOptions(ImportSettings.MappingColumns.DefaultValue, true, false);
+                            defaultUserOptions = PermissionsMappingSettings.ReadDefaultUsersOptions(AppConfig2.NtfsOptions.UsersMappingFile, true, false);
                             if (defaultUserOptions != null && string.IsNullOrEmpty(sourceColumnName) == false)
                             {
                                 List<MappingUsers> objMappedUsersList = defaultUserOptions.PermissionsMapping.UsersList;
