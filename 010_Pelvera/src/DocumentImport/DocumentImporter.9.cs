@@ -47,8 +47,8 @@ namespace DocumentImport
             requiredFieldMissing = false;
             string propertyError = string.Empty;
             string sourceName = string.Empty;
-            // mapping is declared outside the column loop and is not reset for each column, so a
-            // column with no matching mapping can reuse the previous column's default.
+            // mapping is declared outside the column loop and is reset for each column, so a
+            // column with no matching mapping has no default.
             MappingColumns mapping = null;
             try
             {
@@ -59,6 +59,7 @@ namespace DocumentImport
                     {
                         field = null;
                         field = ColumnRegistry.dbv[column];
+                        mapping = null;
                         // Skips columns that have no field, whose field is not in dbq, or that are
                         // not document-property columns.
                         if (field == null || !ColumnRegistry.dbq.Contains(field) || !documentPropertyColumns.Contains(column))
@@ -326,6 +327,7 @@ namespace DocumentImport
                     {
                         field = null;
                         field = ColumnRegistry.dbv[column];
+                        mapping = null;
                         if (field == null || !ColumnRegistry.dbq.Contains(field) || !customPropertyColumns.Contains(column))
                         {
                             continue;
