@@ -430,9 +430,9 @@ namespace DocumentImport
             bool retValue = true;
             if (xw != null && xw.dor)
             {
-                // These conditions are joined with OR, so this gate passes whenever either name is
-                // non-empty or differs from the doy resource value.
-                if (!string.Equals(createdBy, Resources.Messages.doy(), StringComparison.InvariantCultureIgnoreCase) || !string.IsNullOrEmpty(createdBy) || !string.Equals(modifiedBy, Resources.Messages.doy(), StringComparison.InvariantCultureIgnoreCase) || !string.IsNullOrEmpty(modifiedBy))
+                // This gate passes when at least one name is non-empty and differs from the doy
+                // resource value.
+                if ((!string.Equals(createdBy, Resources.Messages.doy(), StringComparison.InvariantCultureIgnoreCase) && !string.IsNullOrEmpty(createdBy)) || (!string.Equals(modifiedBy, Resources.Messages.doy(), StringComparison.InvariantCultureIgnoreCase) && !string.IsNullOrEmpty(modifiedBy)))
                 {
                     if (xl != null)
                     {
@@ -750,9 +750,9 @@ namespace DocumentImport
             {
                 parts = source.Split(' ');
                 firstValue = parts[2];
-                // Substring starts at the comma itself, so the comma stays at the front of
+                // Substring ends before the last comma, so the comma is dropped from
                 // secondValue. If there is no comma, LastIndexOf gives -1 and Substring throws.
-                secondValue = parts[0].Substring(parts[0].LastIndexOf(','));
+                secondValue = parts[0].Substring(0, parts[0].LastIndexOf(','));
                 middleValue = parts[1];
                 computeUserLookup = BuildUserName(destinationFormat, firstValue, secondValue, middleValue);
             }
@@ -760,7 +760,7 @@ namespace DocumentImport
             {
                 parts = source.Split(' ');
                 middleValue = parts[2];
-                secondValue = parts[0].Substring(parts[0].LastIndexOf(','));
+                secondValue = parts[0].Substring(0, parts[0].LastIndexOf(','));
                 firstValue = parts[1];
                 computeUserLookup = BuildUserName(destinationFormat, firstValue, secondValue, middleValue);
             }
