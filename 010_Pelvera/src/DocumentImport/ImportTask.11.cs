@@ -500,12 +500,12 @@ namespace DocumentImport
                                     System.Security.AccessControl.FileSystemRights p = (System.Security.AccessControl.FileSystemRights)Enum.Parse(typeof(System.Security.AccessControl.FileSystemRights), sP, true);
                                     if (this.IsActive)
                                     {
-                                        // When IsActive is set, the comparison is numeric and
+                                        // When IsActive is set, the comparison is bitwise and
                                         // cumulative. FullControl (0x1F01FF) meets Modify
                                         // (0x301BF), so a full-control user also receives the
                                         // levels mapped to Modify. When IsActive is not set, only
                                         // an exact mask matches.
-                                        if (permission >= p)
+                                        if ((permission & p) == p)
                                         {
                                             // Destination holds a comma-separated list of
                                             // SharePoint permission levels. The same level may be
@@ -531,7 +531,7 @@ namespace DocumentImport
                             // an empty binding.
                             if (fileSystemRightsFinal.Count > 0)
                             {
-                                foreach (var fsRight in fileSystemRightsFinal.Distinct().ToList())
+                                foreach (var fsRight in fileSystemRightsFinal.Select(r => r.Trim()).Distinct().ToList())
                                 {
                                     RoleDefinition roleDefinition = null;
                                     // A level missing on the site is reported in returnValue. The
@@ -559,10 +559,17 @@ namespace DocumentImport
                     }
                 }
                 // Role assignments are only written when at least one user received a level.
-                // Otherwise versioning stays as it was set above.
+                // Otherwise versioning is restored directly here.
                 if (rDbcollection.Count > 0)
                 {
                     ApplyRoleAssignmentsByLevel(siteContext, listItem, rDbcollection, isFile, ref returnValue);
+                }
+                else
+                {
+                    list.EnableVersioning = this.ResultStream.IsVersioning();
+                    list.EnableMinorVersions = this.ResultStream.IsMinorVersioning();
+                    list.Update();
+                    context.ExecuteQuery();
                 }
             }
             catch (Exception ex)
@@ -705,6 +712,13 @@ namespace DocumentImport
                     // the merge or replace setting.
                     ApplyRoleAssignmentsByLevel(siteContext, listItem, rDbcollection, true, ref returnValue);
                 }
+                else
+                {
+                    list.EnableVersioning = this.ResultStream.IsVersioning();
+                    list.EnableMinorVersions = this.ResultStream.IsMinorVersioning();
+                    list.Update();
+                    context.ExecuteQuery();
+                }
             }
             catch (Exception ex)
             {
@@ -750,7 +764,7 @@ namespace DocumentImport
                         listItem.ParentList.ParentWeb.BreakRoleInheritance(false, false);
                         foreach (var item in rDbcollection)
                         {
-                            listItem.RoleAssignments.Add(item.Key, item.Value);
+                            listItem.ParentList.ParentWeb.RoleAssignments.Add(item.Key, item.Value);
                         }
                         listItem.ParentList.ParentWeb.Update();
                         break;
@@ -758,7 +772,7 @@ namespace DocumentImport
                         listItem.ParentList.BreakRoleInheritance(false, false);
                         foreach (var item in rDbcollection)
                         {
-                            listItem.RoleAssignments.Add(item.Key, item.Value);
+                            listItem.ParentList.RoleAssignments.Add(item.Key, item.Value);
                         }
                         listItem.ParentList.Update();
                         break;
