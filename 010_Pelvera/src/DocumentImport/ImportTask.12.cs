@@ -135,6 +135,7 @@ namespace DocumentImport
 					try
 					{
 						GroupCollection groups = site.RootWeb.SiteGroups;
+						context.Load(principal);
 						context.Load(groups);
 						context.ExecuteQuery();
 						RoleAssignment groupAssignment;
@@ -658,7 +659,7 @@ namespace DocumentImport
 					connection.Open();
 					query = Messages.ActivitySelectQuery();
 					command = new OleDbCommand(query, connection);
-					activityReader = command.ExecuteReader();
+					activityReader = command.ExecuteReader(System.Data.CommandBehavior.CloseConnection);
 				}
 			}
 			catch (System.Exception ex)
