@@ -510,9 +510,8 @@ namespace DocumentImport
                         DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.__na125081a0ea7a5c88b26f709(), currentObject });
                         if (metadataRow != null)
                         {
-                            // A DBNull value passes this null test, and Convert.ToDateTime then
-                            // throws on it. That aborts the remaining replacements for this item.
-                            if (metadataRow[1] != null)
+                            // A null or DBNull value falls back to DateTime.MinValue.
+                            if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)
                             {
                                 dtVal = Convert.ToDateTime(metadataRow[1]);
                             }
@@ -566,7 +565,7 @@ namespace DocumentImport
                         DataRow metadataRow = Reporter.Rows.Find(new object[] { fileItem.__na125081a0ea7a5c88b26f709(), currentObject });
                         if (metadataRow != null)
                         {
-                            if (metadataRow[1] != null)
+                            if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)
                             {
                                 dtVal = Convert.ToDateTime(metadataRow[1]);
                             }
@@ -642,7 +641,7 @@ namespace DocumentImport
                         metadataRow = Reporter.Rows.Find(new object[] { source.__na125081a0ea7a5c88b26f709(), currentObject });
                         if (metadataRow != null)
                         {
-                            if (metadataRow[1] != null)
+                            if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)
                             {
                                 dtVal = Convert.ToDateTime(metadataRow[1]);
                             }
@@ -693,7 +692,7 @@ namespace DocumentImport
                         metadataRow = Reporter.Rows.Find(new object[] { source.__na125081a0ea7a5c88b26f709(), currentObject });
                         if (metadataRow != null)
                         {
-                            if (metadataRow[1] != null)
+                            if (metadataRow[1] != null && metadataRow[1] != DBNull.Value)
                             {
                                 dtVal = Convert.ToDateTime(metadataRow[1]);
                             }
