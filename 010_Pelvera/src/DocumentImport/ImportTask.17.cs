@@ -24,6 +24,7 @@ namespace DocumentImport
         {
             bool _status = true;
             bool _hasMapping = false;
+            bool _libraryOpened = false;
             int _rowIndex = 0;
             string _fileName = string.Empty;
             string _location = string.Empty;
@@ -175,6 +176,7 @@ namespace DocumentImport
                             createdFolders = new List<string>();
                             createdFiles = new List<string>();
                             ResultStream = currentSite.GetLibrary(_location);
+                            _libraryOpened = true;
                         }
                     }
                     // Reached only when no exception is thrown; an exception leaves the busy flag
@@ -214,9 +216,10 @@ namespace DocumentImport
                 }
                 else
                 {
-                    // Column reading and handler setup run once per library URL; later rows in the
-                    // same library reuse the cached SiteHandler.
-                    if (!TableDefinitions.ContainsKey(ResultStream.GetLibraryUrl()))
+                    // A library object is set up whenever it is opened. Column reading and handler
+                    // setup run once per library URL; later rows in the same library reuse the
+                    // cached SiteHandler.
+                    if (_libraryOpened || !TableDefinitions.ContainsKey(ResultStream.GetLibraryUrl()))
                     {
                         ResultStream.SetCredentialName(PasswordText);
                         ResultStream.SetCredentialSecret(ConnectionString);
@@ -235,6 +238,9 @@ namespace DocumentImport
                         {
                             ResultStream.SetIsRootLibrary(false);
                         }
+                    }
+                    if (!TableDefinitions.ContainsKey(ResultStream.GetLibraryUrl()))
+                    {
                         libraryColumns = ReadLibraryColumns();
                         SiteHandler _siteHandler = new SiteHandler(ResultStream, ColumnList, ImportSettings.ImportOptions, fieldMappings, "", "");
                         TableDefinitions.Add(ResultStream.GetLibraryUrl(), _siteHandler);
