@@ -341,6 +341,7 @@ namespace DocumentImport
                     string targetFolderName = string.Empty;
                     string targetFolderPath = string.Empty;
                     DocumentSource folderSource = null;
+                    string[] pending = null;
                     try
                     {
                         if (isNewItem && FileSystemHelper.IsSystemDirectory(itemPath))
@@ -555,7 +556,7 @@ namespace DocumentImport
                                     // with -1 in RecordCounts and still exist on disk are
                                     // processed again here. The comparison of parent paths ignores
                                     // case, matching Windows path semantics.
-                                    if (OverwriteExisting)
+                                    if (OverwriteExisting && traversal != FolderTraversalOption.TopLevelFilesOnly)
                                     {
                                         try
                                         {
@@ -563,7 +564,7 @@ namespace DocumentImport
                                             // GetParent result does not literally prefix the key.
                                             // Directory.Exists drops entries that have since been
                                             // deleted.
-                                            string[] pending = RecordCounts.Where(m => m.Value == -1 && m.Key.StartsWith((System.IO.Directory.GetParent(m.Key).FullName + "\\")) && System.IO.Directory.Exists(m.Key) && System.IO.Directory.GetParent(m.Key).FullName.ToLower() == itemPath.ToLower()).Select(m => m.Key).ToArray();
+                                            pending = RecordCounts.Where(m => m.Value == -1 && m.Key.StartsWith((System.IO.Directory.GetParent(m.Key).FullName + "\\")) && System.IO.Directory.Exists(m.Key) && System.IO.Directory.GetParent(m.Key).FullName.ToLower() == itemPath.ToLower()).Select(m => m.Key).ToArray();
                                             foreach (string pendingPath in pending)
                                             {
                                                 FolderImportRequest pendingRequest = new FolderImportRequest();
@@ -694,6 +695,10 @@ namespace DocumentImport
                                     }
                                     foreach (string subFolder in subFolders)
                                     {
+                                        if (pending != null && pending.Contains(subFolder, StringComparer.OrdinalIgnoreCase))
+                                        {
+                                            continue;
+                                        }
                                         FolderImportRequest subRequest = new FolderImportRequest();
                                         subRequest.dnq = subFolder;
                                         subRequest.dnr = targetName;
