@@ -551,10 +551,10 @@ namespace DocumentImport
                                         if (FileHelper.FileExists(sourcepath))
                                         {
                                             // A system file is skipped with continue. The finally
-                                            // block still runs, but progress, counter and
-                                            // counterlocal are not advanced, so the next file is
-                                            // checked with the same counterlocal.
-                                            if (FileHelper.IsSystemFile(sourcepath)) { continue; }
+                                            // block still runs, but progress and counter are not
+                                            // advanced. counterlocal is advanced, so the next file
+                                            // is checked with its own position.
+                                            if (FileHelper.IsSystemFile(sourcepath)) { counterlocal++; continue; }
                                             totalFiles++;
                                             totalFilesLength = BytesToKilobytes(FileHelper.GetFileSize(sourcepath));
                                             // Unlike the workbook branch, a single file writes no
@@ -592,7 +592,7 @@ namespace DocumentImport
                                             }
                                             // System folders are skipped just like system files,
                                             // with the same effect on the counters.
-                                            if (FileSystemHelper.IsSystemDirectory(sourcepath)) { continue; }
+                                            if (FileSystemHelper.IsSystemDirectory(sourcepath)) { counterlocal++; continue; }
                                             // Inherited permissions count the source folder itself
                                             // as one folder. Only the progress entry subtracts it
                                             // again.
