@@ -120,7 +120,7 @@ namespace DocumentImport
                                     #region Update status for values found by Text provider expression.
                                     // Both the lookup field and its companion note field are
                                     // written only when there is no error. A failed write is
-                                    // logged but does not turn into a returned error.
+                                    // logged and returned as the error.
                                     if (string.IsNullOrEmpty(errorMessage) && !string.IsNullOrEmpty(lookupValue))
                                     {
                                         try
@@ -131,6 +131,7 @@ namespace DocumentImport
                                         catch (Exception updateException)
                                         {
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ImportModuleName(), Resources.Messages.ApplyTermMetadataSource(), new object[] { Resources.Messages.TextTermUpdateFailed(), column.GetDisplayName(), updateException.Message });
+                                            errorMessage = updateException.Message;
                                         }
                                     }
                                     #endregion
@@ -514,7 +515,7 @@ namespace DocumentImport
                 string[] parts = termPath.Split(new string[] { Resources.Messages.TermSeparator() }, StringSplitOptions.RemoveEmptyEntries);
                 string remainingPath = string.Empty; // Non existing path from left..
                 string currentPath = string.Empty; // Considering path with level.
-                string parentId = column.GetTermSetRoot();
+                string parentId = Guid.Empty.ToString();
                 bool canContinue = true;
 
                 bool hasInvalidCharacters = false;
@@ -570,8 +571,9 @@ namespace DocumentImport
                         else
                         {
                             // When every level exists, remainingPath stays empty and nothing is
-                            // created, so the result is null even though the term is present.
+                            // created, so the deepest existing term is the result.
                             parentId = existingTerm.TermGUID;
+                            result = existingTerm;
                         }
                     }
                     catch (Exception levelException)
@@ -586,8 +588,8 @@ namespace DocumentImport
                 {
                     if (canContinue && !string.IsNullOrEmpty(remainingPath))
                     {
-                        // The parent id starts as the term set root value and must parse as a
-                        // GUID. Failures here set error, so the method throws.
+                        // The parent id starts as an empty GUID, so creation begins at the term
+                        // set when the first level is missing. Failures here set error, so the method throws.
                         result = ExclusionRules.CreateTerms(column.GetSiteContext().GetSiteUrl(), column.GetInternalName(), new Guid(parentId), remainingPath, out error);
                     }
                 }
@@ -675,6 +677,9 @@ namespace DocumentImport
                             // The parent label is passed along with the id so creation can place
                             // the new terms under the deepest existing level.
                             parentLabel = existingTerm.Label;
+                            // When the whole path already exists, the deepest existing term is
+                            // returned.
+                            result = existingTerm;
                         }
                     }
                     catch (Exception levelException)
@@ -689,8 +694,6 @@ namespace DocumentImport
                 {
                     if (canContinue && !string.IsNullOrEmpty(remainingPath))
                     {
-                        // Returns null when the whole path already exists, so callers then fall
-                        // back to other lookups.
                         result = column.CreateTermPath(parentId, parentLabel, remainingPath);
                     }
                 }
