@@ -230,7 +230,7 @@ namespace DocumentImport
             try
             {
                 string taskType = TaskType;
-                if (taskType == Resources.Messages.FileSystemTask() || taskType == Resources.Messages.FolderTask() || taskType == Resources.Messages.NetworkShareTask())
+                if (taskType == Resources.Messages.FileSystemTask() || taskType == Resources.Messages.FolderTask() || taskType == Resources.Messages.NetworkShareTask() || taskType == Resources.Messages.MappedDriveTask())
                 {
                     rows = SearchMetadataRows(path, name, useWildcard, true);
                 }
