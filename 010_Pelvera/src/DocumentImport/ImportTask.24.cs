@@ -68,7 +68,7 @@ namespace DocumentImport {
                             // The text after the last '.' is cut off before the lookup. A token
                             // with no '.' makes Substring(0, -1) throw, which ends in the outer
                             // catch.
-                            value = ResolvePropertyValue(value.Substring(0, value.LastIndexOf('.')), Constants.PROPERTYNAME_FILE, null, path);
+                            value = ResolvePropertyValue(value.Substring(0, value.LastIndexOf('.')), Constants.PROPERTYNAME_QUICKSEARCH, null, path);
                             propertyType = PropertyType.FileProperty;
                         } else if (value.Contains(Constants.METADATA_PROPERTY)) {
                             value = ResolvePropertyValue(value.Substring(0, value.LastIndexOf('.')), Constants.PROPERTYNAME_METADATA, metadataValues, path);
@@ -301,7 +301,7 @@ namespace DocumentImport {
                                         // Plain text is returned as written.
                                         if (!string.IsNullOrEmpty(trueValue)) {
                                             if (trueValue.Contains(Constants.FILE_PROPERTY)) {
-                                                trueValue = ResolvePropertyValue(trueValue.Substring(0, trueValue.LastIndexOf('.')), Constants.PROPERTYNAME_FILE, null, path);
+                                                trueValue = ResolvePropertyValue(trueValue.Substring(0, trueValue.LastIndexOf('.')), Constants.PROPERTYNAME_QUICKSEARCH, null, path);
                                             } else if (trueValue.Contains(Constants.METADATA_PROPERTY)) {
                                                 trueValue = ResolvePropertyValue(trueValue.Substring(0, trueValue.LastIndexOf('.')), Constants.PROPERTYNAME_METADATA, metadataValues, path);
                                             }
@@ -309,7 +309,7 @@ namespace DocumentImport {
 
                                         if (!string.IsNullOrEmpty(falseValue)) {
                                             if (falseValue.Contains(Constants.FILE_PROPERTY)) {
-                                                falseValue = ResolvePropertyValue(falseValue.Substring(0, falseValue.LastIndexOf('.')), Constants.PROPERTYNAME_FILE, null, path);
+                                                falseValue = ResolvePropertyValue(falseValue.Substring(0, falseValue.LastIndexOf('.')), Constants.PROPERTYNAME_QUICKSEARCH, null, path);
                                             } else if (falseValue.Contains(Constants.METADATA_PROPERTY)) {
                                                 falseValue = ResolvePropertyValue(falseValue.Substring(0, falseValue.LastIndexOf('.')), Constants.PROPERTYNAME_METADATA, metadataValues, path);
                                             }
@@ -414,18 +414,16 @@ namespace DocumentImport {
                                         }
                                         if (otherDateText.Contains(Constants.FILE_PROPERTY)) {
                                             // In this case a file token is resolved as a
-                                            // quick-search property, unlike the main value, which
-                                            // uses the file kind.
+                                            // quick-search property, like the main value.
                                             otherDateText = ResolvePropertyValue(otherDateText.Substring(0, otherDateText.LastIndexOf('.')), Constants.PROPERTYNAME_QUICKSEARCH, null, path);
                                             otherDate = DateTime.Parse(otherDateText, CultureInfo.InvariantCulture);
                                         } else if (otherDateText.Contains(Constants.METADATA_PROPERTY)) {
                                             otherDateText = ResolvePropertyValue(otherDateText.Substring(0, otherDateText.LastIndexOf('.')), Constants.PROPERTYNAME_METADATA, metadataValues, path);
                                             // Metadata dates follow the same rule as the main
-                                            // value. They are parsed loosely for the U.S. setting
-                                            // and exactly with dateFormat otherwise. An empty
-                                            // dateFormat makes ParseExact throw, which is caught
-                                            // below.
-                                            if (string.Equals(dateFormat, Constants.U_S, StringComparison.InvariantCultureIgnoreCase)) {
+                                            // value. They are parsed loosely for an empty format or
+                                            // the U.S. setting and exactly with dateFormat
+                                            // otherwise.
+                                            if (string.IsNullOrEmpty(dateFormat) || string.Equals(dateFormat, Constants.U_S, StringComparison.InvariantCultureIgnoreCase)) {
                                                 otherDate = DateTime.Parse(otherDateText, CultureInfo.InvariantCulture);
                                             } else {
                                                 otherDate = DateTime.ParseExact(otherDateText, dateFormat, CultureInfo.InvariantCulture);
