@@ -482,8 +482,8 @@ namespace DocumentImport
                             ResultReader.AddEntry(strFilePath, Messages.TargetFolderCountKey(), 0, 0);
                         }
 
-                        // The folder size is recorded under the file-count key in this method.
-                        ResultReader.AddEntry(strFilePath, Messages.FileCountKey(), docInformation.size, 0);
+                        // The folder size is recorded under the target file-size key in this method.
+                        ResultReader.AddEntry(strFilePath, Messages.TargetFileSizeKey(), docInformation.size, 0);
 
                         migratedBytes += docInformation.size;
                         sourceFailed += (int)docInformation.fileCount;
