@@ -438,10 +438,18 @@ namespace DocumentImport
 
                                     if (TaskType != Resources.Messages.TaskListType())
                                     {
-                                        // This parse is not wrapped locally. A lookup value that
-                                        // will not parse throws to the outer catch, which only
-                                        // logs it, and the date then stays at the current time.
-                                        dtVal = DateTime.Parse(GetFileAttribute(mmSettingsObject.MetadataSettings.FileModifiedDate, orgString, out errorMsg), CultureInfo.CurrentCulture);
+                                        // A lookup value that will not parse is turned into
+                                        // errorMsg so the alternate value can take over.
+                                        try
+                                        {
+                                            dtVal = DateTime.Parse(GetFileAttribute(mmSettingsObject.MetadataSettings.FileModifiedDate, orgString, out errorMsg), CultureInfo.CurrentCulture);
+                                        }
+                                        catch (Exception ex)
+                                        {
+                                            errorMsg = OperationCore.CultureResources.getResource("prefix_error_msg") + ex.Message
+                                                + OperationCore.CultureResources.getResource("in_column_name_msg")
+                                                + mmSettingsObject.MetadataSettings.FileModifiedDate + OperationCore.CultureResources.getResource("error_value_msg") + originalValue + "'";
+                                        }
                                     }
                                     else
                                     {
