@@ -240,12 +240,12 @@ namespace DocumentImport
                             }
                             else
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.Messages.ImportTaskSource(), Resources.Messages.ModifiedByLookupFailed(), message);
-                            // The choice of the current-user alternative here reads the created-by
-                            // alternate type setting, while the alternate name below reads the
+                            // The choice of the current-user alternative here reads the modified-by
+                            // alternate type setting, and the alternate name below reads the
                             // modified-by setting.
                             if (validateResult == Resources.Messages.UserNotFoundStatus() || validateResult == Resources.Messages.GroupNotFoundStatus())
                             {
-                                if (_CurrentPlugin.MetadataSettings.AlternateFolderCreatedByType == AlternatevlaueType.CurrentUser)
+                                if (_CurrentPlugin.MetadataSettings.AlternateFolderModifiedByType == AlternatevlaueType.CurrentUser)
                                 {
                                     message = Resources.Messages.AlternateUserPrefix() + _SystemUserName + Resources.Messages.ModifiedByAlternateSuffix();
                                     alternateResolved = true;
