@@ -1233,8 +1233,8 @@ namespace DocumentImport
                 outcome.SourcePath = sourcePath;
                 outcome.State = context.State;
                 // ToArray takes snapshots, so later changes to the lists do not reach the outcome.
-                outcome.FieldValues = fieldValues.ToArray();
-                outcome.MappedValues = mappedValues.ToArray();
+                outcome.FieldValues = (fieldValues ?? new List<FieldValue>()).ToArray();
+                outcome.MappedValues = (mappedValues ?? new List<FieldValue>()).ToArray();
                 // This is the column-value collection read at line 155, before SplitColumnValues
                 // replaced the handler's collection.
                 outcome.ColumnValues = columnValues;
@@ -1242,15 +1242,16 @@ namespace DocumentImport
                 outcome.Item = item;
                 outcome.Succeeded = succeeded;
 
-                // The list and handler are disposed on every path after the outcome is built. The
-                // outcome holds no reference to either.
+                // The list is disposed on every path after the outcome is built; a handler that
+                // TableDefinitions holds stays for the later items of its list. The outcome holds
+                // no reference to either.
                 if (parentList != null)
                 {
                     parentList.Dispose();
                     parentList = null;
                 }
 
-                if (siteHandler != null)
+                if (siteHandler != null && !TableDefinitions.Values.Contains(siteHandler))
                 {
                     siteHandler.Dispose();
                     siteHandler = null;
