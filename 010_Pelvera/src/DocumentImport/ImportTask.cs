@@ -60,9 +60,9 @@ namespace DocumentImport
                 }
                 catch (SoapException sex)
                 {
-                    // The SOAP fault detail is logged rather than the exception message, because
-                    // for SOAP faults the server's error text is in Detail.
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.MessageErrorLogProcess(), Messages.ObjectExceptionFolderUpload(), new object[] { sex.Detail.Value, w.GetPath() });
+                    // The SOAP fault detail, when present, is logged rather than the exception message,
+                    // because for SOAP faults the server's error text is in Detail.
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.MessageErrorLogProcess(), Messages.ObjectExceptionFolderUpload(), new object[] { sex.Detail != null ? sex.Detail.InnerText : sex.Message, w.GetPath() });
                 }
                 catch (Exception ex)
                 {
@@ -97,7 +97,7 @@ namespace DocumentImport
                 }
                 catch (SoapException sex)
                 {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.MessageErrorLogProcess(), Messages.ObjectExceptionFolderDownload(), new object[] { sex.Detail.Value, w.GetPath() });
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.MessageErrorLogProcess(), Messages.ObjectExceptionFolderDownload(), new object[] { sex.Detail != null ? sex.Detail.InnerText : sex.Message, w.GetPath() });
                 }
                 catch (Exception ex)
                 {
