@@ -504,10 +504,11 @@ namespace DocumentImport {
                         if (!IsSystemFile(filePath))
                         {
                             string fileName = filePath.Substring(filePath.LastIndexOf(Resources.ResourceStrings.ο())+1);
-                            // Throws for a file name with no dot, because LastIndexOf gives -1.
-                            // The outer catch then ends the loop for the rest of this folder.
-                            fileName = fileName.Substring(0, fileName.LastIndexOf(Resources.ResourceStrings.bej()));
-                            extension = filePath.Substring(filePath.LastIndexOf(Resources.ResourceStrings.bej()));
+                            // A file name with no dot keeps its whole name and gets an empty
+                            // extension.
+                            int dotIndex = fileName.LastIndexOf(Resources.ResourceStrings.bej());
+                            extension = (dotIndex >= 0) ? fileName.Substring(dotIndex) : string.Empty;
+                            fileName = (dotIndex >= 0) ? fileName.Substring(0, dotIndex) : fileName;
                             if (ooBIY!=null && EAyJs!=null && EAyJs.Length > 0)
                             {
                                 metadataRow = EAyJs[0];
