@@ -567,11 +567,11 @@ namespace DocumentImport
 			}
 			
 			/// <summary>
-			/// Returns true as soon as any one of the three settings agrees between the two states.
+			/// Returns true only when all three settings agree between the two states.
 			/// </summary>
 			public bool MatchesVersioning(ImportTask.ListVersioningState bp)
 			{
-				return this.copyIsEnable == bp.copyIsEnable || this.majorIsEnable == bp.majorIsEnable || this.contentAppreoveIsEnable == bp.contentAppreoveIsEnable;
+				return this.copyIsEnable == bp.copyIsEnable && this.majorIsEnable == bp.majorIsEnable && this.contentAppreoveIsEnable == bp.contentAppreoveIsEnable;
 			}
 		}
 		
