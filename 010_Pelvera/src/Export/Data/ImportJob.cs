@@ -1008,8 +1008,7 @@ namespace Export.Data
             else if (filepath.EndsWith(ImportMessages.MicrosoftExcelMacroEnabledWorkbook(), StringComparison.InvariantCultureIgnoreCase))
             {
                 metadataColumns.Rows.Clear();
-                if (startIndex == 0)
-                    startIndex = startIndex + 1;
+                startIndex = startIndex + 1;
                 if (startIndex == 1)
                 {
                     metadataColumns.Columns.Clear();
@@ -1414,10 +1413,20 @@ namespace Export.Data
                     string query = string.Empty;
                     connectionstring = new StringBuilder(ConnectionStringHelper.Build(path, ref properties));
                     connection = new OleDbConnection(connectionstring.ToString());
-                    connection.Open();
-                    query = ImportMessages.LogQuery();
-                    command = new OleDbCommand(query, connection);
-                    logReader = command.ExecuteReader();
+                    try
+                    {
+                        connection.Open();
+                        query = ImportMessages.LogQuery();
+                        command = new OleDbCommand(query, connection);
+                        logReader = command.ExecuteReader(CommandBehavior.CloseConnection);
+                    }
+                    catch
+                    {
+                        if (command != null)
+                            command.Dispose();
+                        connection.Dispose();
+                        throw;
+                    }
                 }
             }
             catch (System.Exception ex)
