@@ -70,6 +70,10 @@ namespace Export.Data
 		{
 			get
 			{
+				if (!base.HasRow())
+				{
+					return ImportMessages.DefaultExpression();
+				}
 				this.ColumnName = ImportMessages.UseDefaultColumn();
 				// Convert.ToBoolean accepts any convertible value, not only a boxed bool.
 				if (System.DBNull.Value.Equals(this.Row[this.ColumnName]) || System.Convert.ToBoolean(this.Row[this.ColumnName]))
