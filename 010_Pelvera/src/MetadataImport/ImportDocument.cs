@@ -483,6 +483,7 @@ namespace MetadataImport
                     // Column names are decoded only after all checks pass. The checks above
                     // compare against the names as stored, e.g. a column stored as "A&amp;B" stays
                     // so during the checks and becomes "A&B" here.
+                    String countColName = table.Columns[0].ColumnName;
                     if(!bError)
                     {
                         // Do the character conversion only if everything is fine.
@@ -500,10 +501,10 @@ namespace MetadataImport
 
                     tableRecordCount = new OleDbCommand();
                     tableRecordCount.Connection = threadDBConn;
-                    // This needs at least one column; a table with none throws here and the catch
-                    // below reports it. The count uses the first column name as it stands after
-                    // decoding.
-                    tableRecordCount.CommandText = String.Format(ResourceStrings.SelectColCommand(), table.Columns[0].ColumnName, tableName);
+                    // This needs at least one column; a table with none throws when the name is
+                    // read above and the catch below reports it. The count uses the first column
+                    // name as stored, before decoding.
+                    tableRecordCount.CommandText = String.Format(ResourceStrings.SelectColCommand(), countColName, tableName);
 
                     recordCount = Convert.ToInt64(tableRecordCount.ExecuteScalar());
 
