@@ -139,7 +139,7 @@ namespace Pelvera.Brivolix
             catch (Exception ex)
             {
                 Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.ExportingApp, Constants.WriteToLogCategory, ex.Message);
-
+                throw;
             }
             finally
             {
