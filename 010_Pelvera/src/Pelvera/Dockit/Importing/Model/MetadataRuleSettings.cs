@@ -169,8 +169,8 @@ namespace Pelvera.Dockit.Importing.Model
         {
             get
             {
-                // A missing row gives 0 but an existing row with DBNull gives 1, so the default
-                // depends on whether another setting created the row.
+                // A missing row and an existing row with DBNull both give 0, so the default
+                // does not depend on whether another setting created the row.
                 if (rowExists == false)
                 {
                     return 0;
@@ -178,7 +178,7 @@ namespace Pelvera.Dockit.Importing.Model
                 m_FieldName = "RuleOption";
                 if (DBNull.Value.Equals(m_DataRow[m_FieldName]))
                 {
-                    return 1;
+                    return 0;
                 }
                 // The column is typed Int32, so the unboxing cast matches the stored type.
                 return (int)m_DataRow[m_FieldName];
