@@ -192,7 +192,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                                     Logger.ActiveErrorLogWriter.WriteToLog(Constants.ApplicationModule, Constants.FolderCreationOperation, new object[] { Constants.ActivityParsingError, ex.Message });
                                                 }
 
-                                                if (detailsCollection.Count() > 0)
+                                                if (detailsCollection != null && detailsCollection.Count() > 0)
                                                 {
                                                     // The top-level call passes true, which enables the
                                                     // top-level-only traversal and the parent-folder
@@ -416,7 +416,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     connection.Open();
 
                     command = new OleDbCommand(Constants.ReadAcitvityDetailsQuery, connection);
-                    this._moveActivityReader = command.ExecuteReader();
+                    this._moveActivityReader = command.ExecuteReader(System.Data.CommandBehavior.CloseConnection);
                 }
 
             }
@@ -666,7 +666,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             if (currentEntry != null)
                             {
                                 if (currentEntry.Result < 0 || (
-                                    (currentEntry.Status.StartsWith(Constants.MoveActivityWarning, StringComparison.InvariantCulture) || currentEntry.Status.StartsWith(Constants.MoveActivityServerSideWarning, StringComparison.InvariantCulture))
+                                    (currentEntry.Status.StartsWith(Constants.MoveActivityError, StringComparison.InvariantCulture) || currentEntry.Status.StartsWith(Constants.MoveActivityServerSideError, StringComparison.InvariantCulture))
                                     && currentEntry.Result >= (int)ActivityResult.Warning))
                                 {
                                     result = (int)ActivityResult.Warning;
