@@ -311,7 +311,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     _fileMetadataRuleTable.Columns.Add(new DataColumn(Constants.CheckinCommentColumn, typeof(System.String)));
                     _fileMetadataRuleTable.Columns.Add(new DataColumn(Constants.ApproveMajorVersionColumn, typeof(System.String)));
                     _fileMetadataRuleTable.Columns.Add(new DataColumn(Constants.CheckoutCommentColumn, typeof(System.String)));
-                    _fileMetadataRuleTable.Columns.Add(new DataColumn(Constants.ApprovalCommentColumn, typeof(System.Int32)));
+                    _fileMetadataRuleTable.Columns.Add(new DataColumn(Constants.ApprovalCommentColumn, typeof(System.String)));
                     // Document Version column info
                     _fileMetadataRuleTable.Columns.Add(new DataColumn(Constants.VersionLabelColumn, typeof(System.String)));
                     _fileMetadataRuleTable.Columns.Add(new DataColumn(Constants.FolderLevelColumn, typeof(System.Int32)));
