@@ -321,9 +321,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             DataRow lruleRow = ruleRow;
             string lstrActions = string.Empty;
 
-            // This keeps only the text after the last dot, so "C:\docs\a.txt" yields "txt", and a
-            // source without a dot yields an empty string.
-            string lFileOrFolderName = FilePropertySource.Contains(_txt_Dot) ? FilePropertySource.Substring(FilePropertySource.LastIndexOf(_txt_Dot) + 1) : string.Empty;
+            // Properties are read for the full source path.
+            string lFileOrFolderName = FilePropertySource;
 
             try
             {
@@ -388,8 +387,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             DataRow lruleRow = ruleRow;
             string lstrActions = string.Empty;
             string lstrPropertyValue = string.Empty;
-            // The same last-dot text rule as the basic properties applies here.
-            string lFileOrFolderName = FilePropertySource.Contains(_txt_Dot) ? FilePropertySource.Substring(FilePropertySource.LastIndexOf(_txt_Dot) + 1) : string.Empty;
+            // As for the basic properties, the full source path is used here.
+            string lFileOrFolderName = FilePropertySource;
             string lstrAction = string.Empty;
 
             if (lruleRow != null)
@@ -484,15 +483,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._proSubject, out lstrPropertyValue, out lstrAction);
-                    bitRate = 0;
-                    int.TryParse(lstrPropertyValue, out bitRate);
-                    lruleRow[_str_Subject] = bitRate;
+                    lruleRow[_str_Subject] = lstrPropertyValue;
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._proTitle, out lstrPropertyValue, out lstrAction);
-                    bitRate = 0;
-                    int.TryParse(lstrPropertyValue, out bitRate);
-                    lruleRow[_str_Title] = bitRate;
+                    lruleRow[_str_Title] = lstrPropertyValue;
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._str_Width, out lstrPropertyValue, out lstrAction);
@@ -506,9 +501,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._proComment, out lstrPropertyValue, out lstrAction);
-                    bitRate = 0;
-                    int.TryParse(lstrPropertyValue, out bitRate);
-                    lruleRow[_str_Comment] = bitRate;
+                    lruleRow[_str_Comment] = lstrPropertyValue;
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._str_CommentText, out lstrPropertyValue, out lstrAction);
@@ -518,9 +511,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._proDescriptionAuthor, out lstrPropertyValue, out lstrAction);
-                    bitRate = 0;
-                    int.TryParse(lstrPropertyValue, out bitRate);
-                    lruleRow[_str_PropertyAuthor] = bitRate;
+                    lruleRow[_str_PropertyAuthor] = lstrPropertyValue;
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._dateAcquired, out lstrPropertyValue, out lstrAction);
