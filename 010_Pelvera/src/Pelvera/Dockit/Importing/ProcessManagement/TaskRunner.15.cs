@@ -77,12 +77,12 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     migrationphaseTrack.ActivtyDate = DateTime.Now;
                     migrationphaseTrack.IsEntry = sourceItem.IsEntry;
                     //Validate Target only during delta run or during first run of List
-                    if (_taskType.StartsWith("UpdateTask") || _list == null || !destinationPath.StartsWith(_previousdestinationPath, StringComparison.InvariantCultureIgnoreCase) || ((destinationPath.StartsWith(_previousdestinationPath, StringComparison.InvariantCultureIgnoreCase) && _previousdestinationPath.Length != destinationPath.Length) && (destinationPath.Where(slash => object.Equals(slash, '/')).Count() == _previousdestinationPath.Where(slash => object.Equals(slash, '/')).Count())))
+                    if (_taskType.StartsWith("UpdateTask") || _list == null || !(destinationPath + "/").StartsWith(_previousdestinationPath.TrimEnd('/') + "/", StringComparison.InvariantCultureIgnoreCase) || ((destinationPath.StartsWith(_previousdestinationPath, StringComparison.InvariantCultureIgnoreCase) && _previousdestinationPath.Length != destinationPath.Length) && (destinationPath.Where(slash => object.Equals(slash, '/')).Count() == _previousdestinationPath.Where(slash => object.Equals(slash, '/')).Count())))
                     {
                         // This block runs only on an update task, on the first item (no library
                         // resolved yet), or when the destination leaves the previous library's
-                        // path. A sibling path that shares the prefix also counts when it has the
-                        // same number of slashes. For example, with a previous path of
+                        // path. A sibling path that shares the prefix without a following slash
+                        // also counts. For example, with a previous path of
                         // "/sites/a/Docs", "/sites/a/Docs2" reconnects, while "/sites/a/Docs/Sub"
                         // has one more slash and reuses the cached _list and _web.
                         SPRequestManager migratorRequestManager = new SPRequestManager(_credential, GetRequestParity(), (SPAuthenticationMode)_authentication, _provider, null, ((_taskType.StartsWith("UpdateTask")) || (_taskType.StartsWith("MigrationTask"))) ? true : false);
@@ -231,6 +231,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 catch (Exception ex)
                 {
                     error = ex.Message;
+                    _list = null;
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskRunner", "TargetConnectProcess", new object[] { "Retrieve Library Reference End Time", destinationPath, ex.Message });
                 }
 
