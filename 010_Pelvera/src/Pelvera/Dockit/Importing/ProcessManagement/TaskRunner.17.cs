@@ -203,7 +203,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         // The name is made unique against the intended URL first.
                                         // The URL is then rebuilt from the parent so that it
                                         // matches the renamed folder.
-                                        folderName = GetValidName(true, folderName, relUrl, folderName);
+                                        folderName = GetValidName(true, folderName, relUrl, relativePath);
 
                                         relUrl = parentUrl + VIO.Path.Separator2 + folderName;
 
@@ -666,7 +666,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                             // so only direct children are taken. For example, with
                                             // sourcePath "C:\A", the key "C:\A\f.txt" is taken and
                                             // "C:\A\B\f.txt" is not.
-                                            foreach (string filePath in _entryAcitivityRows.Where((entry) => entry.Value == (int)Importing.ProcessManagement.FileStatus.ImportFinished && entry.Key.StartsWith(sourcePath, StringComparison.InvariantCultureIgnoreCase) && !entry.Key.Remove(0, sourcePath.Length).Trim().Substring(1).Contains(@"\")).Select(entry => entry.Key).ToArray())
+                                            foreach (string filePath in _entryAcitivityRows.Where((entry) => entry.Value == (int)Importing.ProcessManagement.FileStatus.ImportFinished && entry.Key.StartsWith(sourcePath.TrimEnd('\\') + @"\", StringComparison.InvariantCultureIgnoreCase) && !entry.Key.Remove(0, sourcePath.Length).Trim().Substring(1).Contains(@"\")).Select(entry => entry.Key).ToArray())
                                             {
                                                 SourceItemDetails childDetails = new SourceItemDetails();
                                                 childDetails.SourcePath = filePath;
