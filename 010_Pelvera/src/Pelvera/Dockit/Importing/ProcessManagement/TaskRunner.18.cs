@@ -105,10 +105,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 								// siteRelativeURL 200 chars the name is cut to 60 chars.
 								int extraFilePathLength = truncatedFileName.Length  - siteRelativeUrllength ;
 								// Re-derives the stem from the already shortened name, so the
-								// extension taken from the original stays at the end. LastIndexOf
-								// returns -1 for a name with no dot, Substring then throws, and
-								// the catch returns the original name.
-								truncatedFileNameWithOutextension = truncatedFileName.Substring(0, truncatedFileName.LastIndexOf("."));
+								// extension taken from the original stays at the end. A name with
+								// no dot has an empty extension, so the whole name is the stem.
+								truncatedFileNameWithOutextension = truncatedFileName.Substring(0, truncatedFileName.Length - extension.Length);
 								truncatedFileName = truncatedFileNameWithOutextension.Substring(0, truncatedFileNameWithOutextension.Length - extraFilePathLength) + extension;
 								ErrorLog.ActiveErrorLogWriter.WriteToLog(this, SchedulerMessages.PROCESS_DOCUMENT_FOLDERS, Pelvera.DMS.Resources.PelveraResMgrLCIDNeutral.GetString(SchedulerMessages.FILE_NAME_EXTRAOVERSIZE), truncatedFileName);
 							}
@@ -135,7 +134,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 							if (truncatedFileName.Length > siteRelativeUrllength)
 							{
 								int extraFilePathLength = truncatedFileName.Length - siteRelativeUrllength;
-								truncatedFileNameWithOutextension = truncatedFileName.Substring(0, truncatedFileName.LastIndexOf("."));
+								truncatedFileNameWithOutextension = truncatedFileName.Substring(0, truncatedFileName.Length - extension.Length);
 								truncatedFileName = truncatedFileNameWithOutextension.Substring(0, truncatedFileNameWithOutextension.Length - extraFilePathLength) + extension;
 								ErrorLog.ActiveErrorLogWriter.WriteToLog(this, SchedulerMessages.PROCESS_DOCUMENT_FOLDERS, Pelvera.DMS.Resources.PelveraResMgrLCIDNeutral.GetString(SchedulerMessages.FILE_NAME_EXTRAOVERSIZE), truncatedFileName);
 							}
