@@ -204,6 +204,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 									// System files are not counted.
 									if (Pelvera.Dockit.Importing.Model.IO.File.IsSystemFile(itemFullPath))
 									{
+										UpdateRunnerUI(InventoriesProcessed, index, UIUpdateState.Calculation);
+										index++;
 										continue;
 									}
 									sourceFiles++;
@@ -246,6 +248,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 									// System directories are not counted.
 									if (Pelvera.Dockit.Importing.Model.IO.Directory.IsSystemDirectory(itemFullPath))
 									{
+										UpdateRunnerUI(InventoriesProcessed, index, UIUpdateState.Calculation);
+										index++;
 										continue;
 									}
 									// The root folder counts as a folder only when it will be
@@ -610,6 +614,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 										{
 											// Continuing from inside the try still runs the
 											// finally block, which releases the row.
+											UpdateRunnerUI(InventoriesProcessed, index, UIUpdateState.Calculation);
+											index++;
+											contentFileLoopIndex++;
 											continue;
 										}
 										sourceFiles++;
@@ -646,6 +653,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
 										if (Pelvera.Dockit.Importing.Model.IO.Directory.IsSystemDirectory(itemFullPath))
 										{
+											UpdateRunnerUI(InventoriesProcessed, index, UIUpdateState.Calculation);
+											index++;
+											contentFileLoopIndex++;
 											continue;
 										}
 										if (IsRootFolder)
@@ -843,7 +853,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 											}
 											// Each site is kept only once, so the site list counts
 											// distinct users.
-											if (OneDriveSites.Where(site => string.Equals(site, entryRow[ImportingColumns.SharingSiteTitle].ToString())).Count() == 0)
+											if (OneDriveSites.Where(site => string.Equals(site, OneDriveOwner)).Count() == 0)
 											{
 												OneDriveSites.Add(entryRow[ImportingColumns.SharingSiteTitle].ToString().TrimEnd(Delimeter.ToCharArray()));
 											}
