@@ -594,8 +594,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     }
 
                     // A "$" at both ends marks the whole text as a literal-style pattern, and both
-                    // markers are removed. One leading or trailing "$" alone is also removed, and
-                    // a "$" in the middle has its first occurrence dropped.
+                    // markers are removed. A leading "$" alone anchors the rest at the end of the
+                    // name and a trailing one at its start, and a "$" in the middle has its first
+                    // occurrence dropped.
                     if (findCharacters.StartsWith("$") && findCharacters.EndsWith("$") && !findCharacters.EndsWith(@"?0"))
                     {
                         LocalfindCharacters = findCharacters.Substring(1, findCharacters.Length - 2);
@@ -609,7 +610,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     else if (!findCharacters.StartsWith("$") && findCharacters.EndsWith("$"))
                     {
                         index = findCharacters.Length;
-                        findCharacters = findCharacters.Insert(0, "$");
+                        findCharacters = findCharacters.Insert(0, "^");
                         LocalfindCharacters = findCharacters.Substring(0, findCharacters.Length - 1);
                     }
                     else if (findCharacters.Contains("$"))
