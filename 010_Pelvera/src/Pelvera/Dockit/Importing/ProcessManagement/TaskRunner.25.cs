@@ -539,14 +539,14 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                         case "getmonth":
                             // The argument is uppercased and then compared case-insensitively
-                            // against the three allowed formats. The uppercased text is the one
-                            // passed to ToString.
+                            // against the three allowed formats. The uppercased text is passed to
+                            // ToString, except for the year format, which is passed in lower case.
                             string _month = expressionList[1].Trim().TrimStart(trimCharater).TrimEnd(trimCharater).ToUpper();
                             if (string.Equals(_month, Compat.DateTime.MonthFormat(), StringComparison.InvariantCultureIgnoreCase) ||
                              string.Equals(_month, Compat.DateTime.MonthSPFormat(), StringComparison.InvariantCultureIgnoreCase) ||
                              string.Equals(_month, Compat.DateTime.YearFormat(), StringComparison.InvariantCultureIgnoreCase))
                             {
-                                newValue = _sourceDate.ToString(_month);
+                                newValue = _sourceDate.ToString(string.Equals(_month, Compat.DateTime.YearFormat(), StringComparison.InvariantCultureIgnoreCase) ? _month.ToLower() : _month);
                             }
                             else
                             {
