@@ -1421,12 +1421,13 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                         if (GetLobFilterAndQueryValue(content, out filter, out queryValue))
                         {
-                            // The cache is keyed by the full raw content string, filter included.
-                            // Identical content reuses its compiled value and details without
+                            // The cache is keyed by site, list, field and the full raw content string, filter included.
+                            // Identical content for the same field reuses its compiled value and details without
                             // asking the updater again.
-                            if (_lobIDCacheHandler != null && _lobIDCacheHandler.ContainsKey(content))
+                            string cacheKey = field.GetParentList().GetSite().GetUrl() + "\n" + field.GetParentList().GetID().ToString() + "\n" + field.GetName() + "\n" + content;
+                            if (_lobIDCacheHandler != null && _lobIDCacheHandler.ContainsKey(cacheKey))
                             {
-                                cacheObj = _lobIDCacheHandler[content];
+                                cacheObj = _lobIDCacheHandler[cacheKey];
                                 compiledValue = cacheObj.CompiledValue;
                                 details = cacheObj.Details;
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ProtectedStrings.LobLogSource(), "GetPropertyIDCompiledValue : {0} : {1}", new object[] { ProtectedStrings.LobCacheHit(), content });
@@ -1446,9 +1447,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         _lobIDCacheHandler = new Dictionary<string, LobIDCache>();
                                     }
 
-                                    if (_lobIDCacheHandler != null && _lobIDCacheHandler.ContainsKey(content) == false)
+                                    if (_lobIDCacheHandler != null && _lobIDCacheHandler.ContainsKey(cacheKey) == false)
                                     {
-                                        _lobIDCacheHandler.Add(content, new LobIDCache(compiledValue, details));
+                                        _lobIDCacheHandler.Add(cacheKey, new LobIDCache(compiledValue, details));
                                     }
                                 }
                                 else
