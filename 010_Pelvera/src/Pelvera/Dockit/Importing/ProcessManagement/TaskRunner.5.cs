@@ -642,6 +642,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                    objFieldDetails,
                    userValue.ToString().Trim().TrimEnd(Constants.SemiColonDelimiter), out compiledMetadataValue);
                 }
+                else
+                {
+                    retValue = Constants.NotMapped;
+                }
             }
             catch (Exception e)
             {
