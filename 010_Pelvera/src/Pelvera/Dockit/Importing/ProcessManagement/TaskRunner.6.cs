@@ -990,6 +990,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 if (_targetFile != null && !String.IsNullOrEmpty(_targetFolderUrl))
                 {
                     DropOffLibraryFileImportProcess(absoluteSourceFilePath, _targetFile);
+                    _resutl = true;
                 }
                 else
                 {
@@ -1004,8 +1005,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     new object[]{" Target Folder Not Available Or Throwing CallStack Exception Due To Event Receiver And Delegate Control ", sourceFile.SPFileRelativeFullName, exc.Message});
                 return false;
             }
-            // _resutl is never set to true in this method, so even after a successful routed
-            // import the caller gets false.
+            // _resutl is true only after a successful routed import, so the caller then moves
+            // or deletes the dropped file.
             return _resutl;
         }
     }
