@@ -989,8 +989,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 if (_targetFile != null && !String.IsNullOrEmpty(_targetFolderUrl))
                 {
-                    DropOffLibraryFileImportProcess(absoluteSourceFilePath, _targetFile);
-                    _resutl = true;
+                    _resutl = DropOffLibraryFileImportProcess(absoluteSourceFilePath, _targetFile);
                 }
                 else
                 {

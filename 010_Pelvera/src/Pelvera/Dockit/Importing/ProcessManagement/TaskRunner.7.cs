@@ -34,8 +34,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// Imports one local file into a document library and always ends by passing the activity
         /// record to TrackProcess, whether the import succeeded, failed or threw. The upload path
         /// depends on the SharePoint version family reported by the target site's request manager.
+        /// Returns whether the file was imported.
         /// </summary>
-        private void DropOffLibraryFileImportProcess(string sourceFilePath, File targetFile)
+        private bool DropOffLibraryFileImportProcess(string sourceFilePath, File targetFile)
          {
              bool _importResult = false;
              string _errorMessage = string.Empty;
@@ -62,8 +63,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                  if (string.IsNullOrEmpty(_errorMessage))
                      {
                      // Opened read-only with FileShare.Read, so other readers can still open the
-                     // source file during the upload but writers are locked out. The stream is not
-                     // closed in this method.
+                     // source file during the upload but writers are locked out. The stream is
+                     // closed once the import attempt ends.
                      sourceFilefs = System.IO.File.Open(_sourcePath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read);
                      //import document library file into SharePoint 2007/2010
                      if ((_spversionfamily == SPVersionFamily.SP2010) || (_spversionfamily == SPVersionFamily.SP2007))
@@ -148,12 +149,16 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                              _activityLogData.Remarks = ex.Message;
                              _activityLogData.Status = Names.Failure;
                          }
-                         // When the call returns false without throwing, Result and Status stay as
-                         // the new ActivityLogData set them; no failure is written on this path.
+                         // When the call returns false without throwing, a failure is written.
                          if (_importResult == true)
                          {
                              _activityLogData.Result = 1;
                              _activityLogData.Status = Names.Success;
+                         }
+                         else
+                         {
+                             _activityLogData.Result = -1;
+                             _activityLogData.Status = Names.Failure;
                          }
                      }
                          //import document library file into other versions
@@ -162,11 +167,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                          try
                          {
                              _importResult = _targetFile.ImportDocumentLibraryFile(sourceFilefs, true, false, _fileOption == ExistingFileSettingsOptions.Overwrite, _importErrorMessage);
-                             // _errorMessage is still empty at this point, so this branch never
-                             // runs and any call that returns without throwing is recorded as a
-                             // success, even if it returned false. Result and Status are not set
+                             // _errorMessage is still empty at this point, so this branch runs
+                             // when the call returned false. Result and Status are not set
                              // to success here.
-                             if (!string.IsNullOrEmpty(_errorMessage))
+                             if (!_importResult || !string.IsNullOrEmpty(_errorMessage))
                              {
                                  _importResult = false;
                                  _activityLogData.Result = -1;
@@ -210,8 +214,16 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                  _activityLogData.Status = Names.Failure;
                  ErrorLog.ActiveErrorLogWriter.WriteToLog(Names.ImportProcess, Names.ImportProcessData_File, ex.Message);
              }
+             finally
+             {
+                 if (sourceFilefs != null)
+                 {
+                     sourceFilefs.Close();
+                 }
+             }
              // Runs after every path, so each import attempt yields exactly one activity record.
              TrackProcess(_activityLogData) ;
+             return _importResult;
          }
 
         #endregion
