@@ -986,12 +986,12 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                                     if (_isMapDependents)
                                     {
-                                        // With dependents on, every mapping whose numeric flag
-                                        // value is at or below the effective rights is granted, so
+                                        // With dependents on, every mapping whose flags are all
+                                        // contained in the effective rights is granted, so
                                         // higher rights also pick up lower levels. This compares
-                                        // enum values as numbers, not as subsets of flags. With
+                                        // enum values as subsets of flags, not as numbers. With
                                         // dependents off, only an exact match counts.
-                                        if (effectiveRights >= srcPermissionValue)
+                                        if ((effectiveRights & srcPermissionValue) == srcPermissionValue)
                                         {
                                             // One NTFS right can map to several SharePoint levels,
                                             // separated by commas. The pieces are not trimmed.
