@@ -67,6 +67,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// </summary>
         private void GetSharePermissionsAndAssign(BaseContainer folder, string sourcepath, List<MappingUsers> usersList, Dictionary<string, string> sharePermissions, ref string errorMessage)
         {
+            List versionedList = null;
             try
             {
                 BaseFS srcBaseFs = null;
@@ -87,10 +88,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 siteContext.Load(item);
 
                 // Versioning is switched off here so the permission update does not add a version.
-                // AssignRolesAndPermissions restores it from the list settings.
+                // It is restored from the list settings when this method finishes.
                 fileList.EnableVersioning = false;
                 fileList.Update();
                 siteContext.ExecuteQuery();
+                versionedList = fileList;
 
                 // An empty or null mapping set leaves mappingPermissions empty, so no user gets
                 // any role.
@@ -222,6 +224,32 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.TaskRunnerErrorLogGroup, Resources.PermissionsErrorLog, ex.Message);
             }
+            finally
+            {
+                RestoreVersioning(versionedList, Resources.TaskRunnerErrorLogGroup, Resources.PermissionsErrorLog);
+            }
+        }
+
+        /// <summary>
+        /// Restores the versioning of a list that a permission update switched off, from the list
+        /// settings. A failure is logged under the caller's group and message.
+        /// </summary>
+        private void RestoreVersioning(List versionedList, string logGroup, string logMessage)
+        {
+            if (versionedList != null)
+            {
+                try
+                {
+                    versionedList.EnableVersioning = this._list.CanMaintainMinorVersions();
+                    versionedList.EnableMinorVersions = this._list.CanMaintainFileCheckOutVersion();
+                    versionedList.Update();
+                    versionedList.Context.ExecuteQuery();
+                }
+                catch (Exception ex)
+                {
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(logGroup, logMessage, ex.Message);
+                }
+            }
         }
 
         /// <summary>
@@ -252,12 +280,12 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 {
                     case LevelofAssignment.Site:
                         {
-                            // Site and List break inheritance on the web or list, but the
-                            // assignments are still added to the item's RoleAssignments.
+                            // Site and List break inheritance on the web or list, and the
+                            // assignments are added to that web's or list's RoleAssignments.
                             item.ParentList.ParentWeb.BreakRoleInheritance(false, false);
                             foreach (KeyValuePair<Principal, RoleDefinitionBindingCollection> uAndRole in targetRoles)
                             {
-                                item.RoleAssignments.Add(uAndRole.Key, uAndRole.Value);
+                                item.ParentList.ParentWeb.RoleAssignments.Add(uAndRole.Key, uAndRole.Value);
                             }
                             item.ParentList.ParentWeb.Update();
                             break;
@@ -267,7 +295,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             item.ParentList.BreakRoleInheritance(false, false);
                             foreach (KeyValuePair<Principal, RoleDefinitionBindingCollection> uAndRole in targetRoles)
                             {
-                                item.RoleAssignments.Add(uAndRole.Key, uAndRole.Value);
+                                item.ParentList.RoleAssignments.Add(uAndRole.Key, uAndRole.Value);
                             }
                             item.ParentList.Update();
                             break;
