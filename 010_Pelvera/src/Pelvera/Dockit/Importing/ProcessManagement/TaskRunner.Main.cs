@@ -45,8 +45,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             ItemDetails itemToMigrate = null;
             Dictionary<string, object> propertyValue = null;
             Dictionary<ChoiceType, System.Collections.Specialized.StringCollection> choiceFields = null;
-            List<CustomFieldInformation> defaultFields = null;
-            List<CustomFieldInformation> customFields = null;
+            List<CustomFieldInformation> defaultFields = new List<CustomFieldInformation>();
+            List<CustomFieldInformation> customFields = new List<CustomFieldInformation>();
             DestinationItemDetails trackInfo = null;
             
             try
@@ -254,10 +254,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             {
                                 logData.Info = AppendActionString(logData.Info, string.Concat(ImportApplicationConstants.UserPermissionMessagePrefix, _userName, ImportApplicationConstants.UserPermissionMessageSuffix));
                             }
-                            // This test excludes only TaskTypeCheckIn, so TaskTypeCheckInFolders
-                            // files go through the import path here. At line 715 both check-in
-                            // types are excluded.
-                            if (_taskType != ImportApplicationConstants.TaskTypeCheckIn)
+                            // Both check-in types are excluded here, as in the path used when
+                            // errors are allowed.
+                            if (_taskType != ImportApplicationConstants.TaskTypeCheckIn && _taskType != ImportApplicationConstants.TaskTypeCheckInFolders)
                             {
                                 if (!sourceItemInfo.Exists)
                                 {
@@ -536,10 +535,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                             break;
                                         case CheckedOutUserOptions.Overwrite:
                                             string logMessage = ImportApplicationConstants.ConstantEmpty;
-                                            // Here the undo runs even in a validation run, unlike
-                                            // the import path, so a validation run changes the
-                                            // checkout state.
-                                            if (UndoCheckOut(sourceItemInfo, ref logMessage))
+                                            // A validation run skips the undo, as in the import
+                                            // path, so it does not change the checkout state.
+                                            if (_isTaskValidationRun || UndoCheckOut(sourceItemInfo, ref logMessage))
                                             {
                                                 logData.Result = 2;
                                                 if (_isTaskValidationRun)
@@ -565,7 +563,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                             // Result 3 is set before the check-in so a success
                                             // keeps it. A failure replaces it with -4.
                                             logData.Result = 3;
-                                            string logCheckinMessage = CheckIn(sourceItemInfo, GetImportComments(defaultFields[7].CustomFieldValue.ToString(), false));
+                                            string logCheckinMessage = _isTaskValidationRun ? string.Empty : CheckIn(sourceItemInfo, GetImportComments(defaultFields[7].CustomFieldValue.ToString(), false));
                                             if (!string.IsNullOrEmpty(logCheckinMessage))
                                             {
                                                 logData.Result = -4;
@@ -598,9 +596,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             {
                                 logData.Info = AppendActionString(logData.Info, string.Concat(ImportApplicationConstants.UserPermissionMessagePrefix, _userName, ImportApplicationConstants.UserPermissionMessageSuffix));
                             }
-                            // For folders, TaskTypeCheckInFolders also passes the test at line
-                            // 565, so the import block there runs after this one, and its status
-                            // and result replace the ones set here.
+                            // For folders, both check-in types are handled here only; the import
+                            // block below excludes them, so the status and result set here stay.
                             if (_taskType == ImportApplicationConstants.TaskTypeCheckIn || _taskType == ImportApplicationConstants.TaskTypeCheckInFolders)
                             {
                                 if (folderInfo.Exists)
@@ -636,7 +633,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             //File Import/Move/Copy
                             //Check if the file already exists at the destination in destination folder location..
 
-                            if (_taskType != ImportApplicationConstants.TaskTypeCheckIn)
+                            if (_taskType != ImportApplicationConstants.TaskTypeCheckIn && _taskType != ImportApplicationConstants.TaskTypeCheckInFolders)
 
                             {
                                 if (!folderInfo.Exists)
@@ -1080,7 +1077,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                             break;
                                         case CheckedOutUserOptions.Overwrite:
                                             string logMessage = ImportApplicationConstants.ConstantEmpty;
-                                            if (UndoCheckOut(sourceItemInfo, ref logMessage))
+                                            if (_isTaskValidationRun || UndoCheckOut(sourceItemInfo, ref logMessage))
                                             {
                                                 logData.Result = 2;
                                                 if (_isTaskValidationRun)
@@ -1108,7 +1105,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                             break;
                                         case CheckedOutUserOptions.CheckIn:
                                             logData.Result = 3;
-                                            string logCheckinMessage = CheckIn(sourceItemInfo, GetImportComments(defaultFields[7].CustomFieldValue.ToString(), false));
+                                            string logCheckinMessage = _isTaskValidationRun ? string.Empty : CheckIn(sourceItemInfo, GetImportComments(defaultFields[7].CustomFieldValue.ToString(), false));
                                             if (!string.IsNullOrEmpty(logCheckinMessage))
                                             {
                                                 logData.Result = -4;
