@@ -406,7 +406,7 @@ namespace App.Principals
                                             }
                                         }
                                     }
-                                    while (this.Batch.Total > 0 && this.Processed.Count < this.Items.Count);
+                                    while (this.Batch.Total > 0 && this.Processed.Count < this.Items.Distinct().Count());
                                     this.Batch = null;
                                     this.Processed = null;
                                 }
