@@ -146,7 +146,7 @@ namespace App.Principals
                     // The null check guards only the path; a null folder still throws on Exists
                     // below, and the outer catch logs it with an empty path.
                     folderPath = folderInfo?.ServerRelativeUrl ?? string.Empty;
-                    string escapedPath = StringExtensions.EscapeUri(folderPath);
+                    string escapedPath = SecurityElement.Escape(folderPath);
                     // A missing folder is logged as a warning and skipped, with no call made to
                     // the list service.
                     if (!folderInfo.Exists)
