@@ -735,8 +735,8 @@ namespace App.Principals
                 this.element = document;
                 // GetAttributeOrWarn is given the element itself. Name and Id come from attributes
                 // of this element, not from child nodes.
-                this.Name3 = XmlElementExtensions.GetAttributeOrWarn(document, ResourceStrings.dyp());
-                this.Id = XmlElementExtensions.GetAttributeOrWarn(document, ResourceStrings.dyi());
+                this.Name3 = XmlElementExtensions.GetAttributeOrWarn(document, ResourceStrings.dyi());
+                this.Id = XmlElementExtensions.GetAttributeOrWarn(document, ResourceStrings.dyp());
             }
 
             protected override bool GetAddSetNamePropertyValue()
@@ -887,7 +887,8 @@ namespace App.Principals
                                 // The lookup compares Ids case-insensitively.
                                 FieldDefinition sharedField = this.ContentType.ParentList.Fields.Result.FirstOrDefault(x => x.Id.Equals(internalName, StringComparison.InvariantCultureIgnoreCase));
 
-                                sharedFields.Add(sharedField);
+                                if (sharedField != null)
+                                    sharedFields.Add(sharedField);
                             }
                         }
                     }
