@@ -404,8 +404,8 @@ namespace App.Principals
                                     else if (matchedField.TypeAsString == ResourceStrings.etl())
                                     {
                                         // This branch has its own catch, so a failed lookup is
-                                        // logged with a separate message, and the field is never
-                                        // added to the result, not even with its raw value.
+                                        // logged with a separate message, and the field is then
+                                        // left out of the result.
                                         try
                                         {
                                             string[] lookupParts = Owner.SplitValues(rawValue);
@@ -438,6 +438,7 @@ namespace App.Principals
                                                     lookupIndex++;
                                                 }
                                             }
+                                            metadata.Add(matchedField, new TextPair(rawValue, resultValue));
                                         }
                                         catch (Exception innerError)
                                         {
