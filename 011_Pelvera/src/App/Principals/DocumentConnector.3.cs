@@ -27,7 +27,7 @@ namespace App.Principals
 					siteUrl = this.Source.SiteUrl;
 					string fileName = this.Source.Id;
 					ContentScanner library = this.Source.ParentList;
-					string contentUrl = string.Format(ResourceStrings.FileDownloadUrlFormat(), library.Title.TrimEnd('/'), library.Id, fileName);
+					string contentUrl = string.Format(ResourceStrings.FileDownloadUrlFormat(), library.ApiHandler.BaseUrl.TrimEnd('/'), library.Id, fileName);
 					// ResponseHeadersRead returns once the headers arrive, so the body streams
 					// straight into the destination instead of being buffered first.
 					using (HttpResponseMessage response = await this.Client2.SendRequestAsync(contentUrl, HttpCompletionOption.ResponseHeadersRead, default(CancellationToken)))
