@@ -184,8 +184,8 @@ namespace App.Principals
                             var fields = ils.GetVersionCollection(Source.List.Id.ToString(), Source.Id, ResourceStrings.eoq());
                             // Versions and version-list entries are paired by their 1-based
                             // position. For example, the 2nd version is reported only if the 2nd
-                            // entry is not hidden. The break only leaves the inner loop, so the
-                            // outer loop goes on to the next version.
+                            // entry is not hidden. When the action returns false, the whole
+                            // enumeration stops.
                             var versionIndex = 0;
                             foreach (XmlElement version in versions.ChildNodes)
                             {
@@ -200,7 +200,7 @@ namespace App.Principals
                                     var isHidden = Convert.ToBoolean(hiddenText);
                                     if (!isHidden && versionIndex == fieldIndex)
                                     {
-                                        if (!await action(new FileVersion(Source, Source.List, version, fields.ChildNodes))) break;
+                                        if (!await action(new FileVersion(Source, Source.List, version, fields.ChildNodes))) return;
                                     }
                                 }
                             }
