@@ -417,10 +417,9 @@ namespace App.Principals
                                 // receives the title filter built from fileTitle. Both are passed
                                 // to GetListItemsAsync in that argument order.
                                 this.rowLimitElement.InnerXml = this.titleBuilder.ToString();
-                                // fileTitle is concatenated into the XML without escaping, so
-                                // characters that are markup in XML will change the resulting
-                                // InnerXml.
-                                this.viewFieldsElement.InnerXml = ResourceStrings.TitleFilterPrefix() + this.owner.fileTitle + ResourceStrings.TitleFilterSuffix();
+                                // fileTitle is escaped before it is concatenated into the XML, so
+                                // characters that are markup in XML stay part of the title text.
+                                this.viewFieldsElement.InnerXml = ResourceStrings.TitleFilterPrefix() + System.Security.SecurityElement.Escape(this.owner.fileTitle) + ResourceStrings.TitleFilterSuffix();
                                 this.queryElement.InnerXml = ResourceStrings.QueryXml();
                                 this.listsClient = new Pelvera.SharePoint.Core.ListManagement.Lists(this.owner.Client);
                             }
