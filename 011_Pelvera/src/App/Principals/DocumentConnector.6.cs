@@ -217,7 +217,7 @@ namespace App.Principals
                                                         timestamp = DateTime.MinValue;
                                                         if (!string.IsNullOrEmpty(listTitle))
                                                         {
-                                                            if (owner.zJfRZ(StringExtensions.AfterSeparator(listTitle), out timestamp))
+                                                            if (!owner.zJfRZ(StringExtensions.AfterSeparator(listTitle), out timestamp))
                                                             {
                                                                 if (!DateTime.TryParse(StringExtensions.AfterSeparator(listTitle), out timestamp))
                                                                 {
