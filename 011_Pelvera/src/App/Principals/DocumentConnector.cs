@@ -571,10 +571,11 @@ namespace App.Principals
                         ClientContextExtensions.ExecuteQueryWithRetry(context, 4, 80);
                         foreach (SharingLinkInfo link in sharingInfo.SharingLinks)
                         {
-                            // Keys are the link kind; two links of the same kind make Add throw,
-                            // and the catch then returns only the links added so far. A null link
+                            // Keys are the link kind; when two links share a kind, the first one
+                            // is kept and the rest of the links are still read. A null link
                             // URL is stored as an empty string.
-                            links.Add(link.LinkKind.ToString(), link.Url ?? string.Empty);
+                            if (!links.ContainsKey(link.LinkKind.ToString()))
+                                links.Add(link.LinkKind.ToString(), link.Url ?? string.Empty);
                         }
                     }
                 }
