@@ -102,9 +102,9 @@ namespace App.Principals
                                     words[j]);
                             }
                         }
-                        else if (!string.IsNullOrEmpty(anyKeywords))
-                            anyBuilder.AppendFormat(ResourceStrings.eiq(), separator, anyKeywords);
                     }
+                    else if (!string.IsNullOrEmpty(anyKeywords))
+                        anyBuilder.AppendFormat(ResourceStrings.eiq(), separator, anyKeywords);
 
                     query.Append(anyBuilder.ToString());
                 }
@@ -126,6 +126,8 @@ namespace App.Principals
                             property.operatorName, index));
                         index++;
                     }
+
+                    entries.RemoveAll(item => item == null);
 
                     if (entries.Count > 0)
                     {
@@ -316,7 +318,7 @@ namespace App.Principals
                     {
                         anyBuilder.AppendFormat(ResourceStrings.ehp());
 
-                        for (int i = 0; i < phraseMatches.Count - 1; i++)
+                        for (int i = 0; i <= phraseMatches.Count - 1; i++)
                         {
                             anyBuilder.AppendFormat(ResourceStrings.ehq(), i > 0 ? ResourceStrings.ehr() : string.Empty,
                                 phraseMatches[i].ToString());
@@ -345,7 +347,7 @@ namespace App.Principals
                             else
                                 anyBuilder.AppendFormat(ResourceStrings.ehr());
 
-                            for (int j = 0; j < wordCount - 1; j++)
+                            for (int j = 0; j <= wordCount - 1; j++)
                             {
                                 anyBuilder.AppendFormat(ResourceStrings.ehu(), j > 0 ? ResourceStrings.ehr() : string.Empty,
                                     words[j]);
