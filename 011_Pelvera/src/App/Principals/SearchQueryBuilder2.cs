@@ -195,9 +195,8 @@ namespace App.Principals
                                     description = description,
                                     modifiedDate = StringToDateConversion(date)
                                 });
-                                // Returning false stops reading the properties of the current
-                                // result.
-                                if (!previewOrCancel) break;
+                                // Returning false stops reading any further results.
+                                if (!previewOrCancel) return;
                                 // The fields are cleared so the next item needs all four values
                                 // again, and none of them carry over.
                                 title = string.Empty;
@@ -350,10 +349,10 @@ namespace App.Principals
                     queryText.Append(ResourceStrings.emo());
                     queryText.Append(ResourceStrings.fda());
                     queryText.Append(ResourceStrings.fdb());
-                    if (string.IsNullOrWhiteSpace(queryText.ToString()))
+                    if (string.IsNullOrWhiteSpace(owner.vb.ToString()))
                         queryText.Append(ResourceStrings.fdc());
                     else
-                        queryText.Append(string.Concat(ResourceStrings.fdd(), queryText.ToString(), ResourceStrings.ehw()));
+                        queryText.Append(string.Concat(ResourceStrings.fdd(), owner.vb.ToString(), ResourceStrings.ehw()));
                     queryText.Append(ResourceStrings.fdg());
                     queryText.Append(ResourceStrings.fdh());
                     queryText.Append(ResourceStrings.fdi() + owner.uq + ResourceStrings.fdj());
@@ -467,9 +466,8 @@ namespace App.Principals
                             doc.LoadXml(ResourceStrings.emo() + responsexml);
                             var relevantResults = doc.GetElementsByTagName(ResourceStrings.emq());
 
-                            // These fields are not reset between results. If a later result lacks
-                            // a field or has it empty, that field keeps the value from an earlier
-                            // result.
+                            // These fields are reset at the start of each result, so a field that
+                            // a result lacks or has empty keeps its default.
                             var url = string.Empty;
                             var title = string.Empty;
                             var description = string.Empty;
@@ -483,6 +481,11 @@ namespace App.Principals
                                 {
                                     try
                                     {
+                                        url = string.Empty;
+                                        title = string.Empty;
+                                        description = string.Empty;
+                                        createdTime = DateTime.MinValue;
+                                        modifiedTime = DateTime.MinValue;
                                         XmlNode xmlNode = relevantResults.Item(i);
                                         if (xmlNode != null)
                                             foreach (XmlNode wssId in xmlNode)
@@ -574,8 +577,7 @@ namespace App.Principals
 
 
                                         // The item is sent even when none of the fields were
-                                        // found. In that case the fields keep their earlier values
-                                        // or their defaults.
+                                        // found. In that case the fields keep their defaults.
                                         var previewOrCancel = await function(new SearchResultItem
                                         {
                                             title = title,
