@@ -520,7 +520,7 @@ namespace App.Principals
 
 		public string SiteUrl
 		{
-			get { return pendingFormsToken; }
+			get { return Options.Url; }
 		}
 	}
 }
