@@ -231,6 +231,8 @@ namespace App.Principals
                                     web = new SharePointWeb(Session, navigator);
                                     serverRelativeUrl = web.ServerRelativeUrl;
                                 }
+
+                                if (string.IsNullOrEmpty(serverRelativeUrl) && !TryGetParentUrl(state.ResolvedUrl, out state.ResolvedUrl)) break;
                             }
                             else
                             {
@@ -250,8 +252,8 @@ namespace App.Principals
 
                                 // An unsupported content type is treated like a failed request and
                                 // the walk moves to the parent address. A supported body that
-                                // yields an empty server-relative address is retried at the same
-                                // address, because nothing here moves the state.
+                                // yields an empty server-relative address also moves the walk to
+                                // the parent address.
                                 if (!TryGetParentUrl(state.ResolvedUrl, out state.ResolvedUrl)) break;
                             }
                         }
