@@ -550,6 +550,9 @@ namespace App.Principals
                         try
                         {
                             _index = memberNode.IndexOf(_newLine + ResourceStrings.LessThan(), _newLine.Length);
+
+                            if (-1 == _index) break;
+
                             // The field name is read after the newline plus a 4-character lead-in,
                             // up to the next newline followed by "<", and is then HTML-decoded.
                             _columnNode = memberNode.Substring(_newLine.Length + 4, (_index) - (_newLine.Length + 4));
