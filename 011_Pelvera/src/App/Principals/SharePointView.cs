@@ -354,10 +354,10 @@ namespace App.Principals
                         views.Url = owner.ParentWeb.Url.TrimEnd('/') + ResourceStrings.elr();
                         if (element.Attributes[ResourceStrings.dyi()] != null)
                             viewId = XmlElementExtensions.GetAttributeOrWarn(element,ResourceStrings.dyi());
-                        // The view's own id is passed where MountAsync passes the list id. viewId
+                        // The list id is passed first, as in MountAsync. viewId
                         // stays empty when the element has no id attribute.
                         var viewNode = await Pelvera.SharePoint.Core.ViewManagement.ViewsHelper.GetViewByIdAsync(views,
-                            id.ToString(), viewId);
+                            owner.ParentList.Id.ToString(), viewId);
 
                         // If several children match, the last one wins. If none match, an empty
                         // string is returned.
