@@ -887,6 +887,7 @@ namespace App.Principals
             /// UTC+2 is stored as -120. It stays 0 until LoadTimeZoneInfo runs.
             /// </summary>
             private int timeZoneBias = 0;
+            private bool timeZoneBiasLoaded;
 
             internal SoapWebProvider(SharePointWeb web) : base(web)
             {
@@ -1209,13 +1210,15 @@ namespace App.Principals
 
                 if (!int.TryParse(biasNode?.InnerText, out timeZoneBias))
                     timeZoneBias = -(int)TimeZoneInfo.Local.BaseUtcOffset.TotalMinutes;
+
+                timeZoneBiasLoaded = true;
             }
 
             private TimeZoneInfo GetTimeZoneInfo()
             {
-                // A bias of 0 returns the local zone, not UTC. A server whose bias is truly zero
-                // is therefore read as being in this machine's zone.
-                if (timeZoneBias == 0) return TimeZoneInfo.Local;
+                // A loaded bias of 0 returns UTC. Before any bias is loaded, the local zone is
+                // returned.
+                if (timeZoneBias == 0) return timeZoneBiasLoaded ? TimeZoneInfo.Utc : TimeZoneInfo.Local;
 
                 // Picks the first system zone whose base offset cancels the bias. For example, a
                 // bias of 300 matches a zone at UTC-05:00. Daylight rules are ignored, and among
