@@ -27,7 +27,7 @@ namespace App.Principals
                     // Slashes are trimmed and the path is URL-decoded so it matches the unescaped
                     // path the server stores. For example, "/Shared%20Docs/A/" becomes "Shared
                     // Docs/A".
-                    string folderPath = HttpUtility.UrlDecode(folderUrl.AbsolutePath.Trim(new char[]
+                    string folderPath = Uri.UnescapeDataString(folderUrl.AbsolutePath.Trim(new char[]
                     {
                         '/'
                     }));
