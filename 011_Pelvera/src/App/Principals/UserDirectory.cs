@@ -75,8 +75,8 @@ namespace App.Principals
                             (!string.IsNullOrEmpty(principal.Title) && principal.Title.Equals(query, StringComparison.InvariantCultureIgnoreCase))));
                         break;
                     case SPUserQueryType.LoginName:
-                        // The single-field cases have no empty-field guard, so a principal with a
-                        // null field in the compared property throws here. The catch below then
+                        // The login, trimmed-login and display-name cases have no empty-field guard, so a
+                        // principal with a null field in the compared property throws here. The catch below then
                         // logs it and the server lookup runs instead.
                         result = ToSearchPrincipal(principals.Where(principal => principal.LoginName.Equals(query, StringComparison.InvariantCultureIgnoreCase)));
                         break;
@@ -87,7 +87,7 @@ namespace App.Principals
                         result = ToSearchPrincipal(principals.Where(principal => principal.Title.Equals(query, StringComparison.InvariantCultureIgnoreCase)));
                         break;
                     case SPUserQueryType.EmailAddress:
-                        result = ToSearchPrincipal(principals.Where(principal => principal.Email.Equals(query, StringComparison.InvariantCultureIgnoreCase)));
+                        result = ToSearchPrincipal(principals.Where(principal => string.Equals(principal.Email, query, StringComparison.InvariantCultureIgnoreCase)));
                         break;
                 }
             }
@@ -196,12 +196,18 @@ namespace App.Principals
                     throw new NotSupportedException(ResourceStrings.fpx());
                 }
 
-                // A query is sent to the server at most once for the lifetime of this directory,
-                // because the key is never removed. A repeat returns NotFound even when the first
-                // attempt succeeded or failed, so a caller that relies on a retry after a
-                // transient error will not get one.
+                // A query that resolved is answered again from the principal it resolved to. A
+                // failed attempt releases the query so that a later call retries it, while a
+                // repeat made during an attempt still in progress returns NotFound.
                 if (ensuredQueries.TryAdd(query, 0) == false)
                 {
+                    int ensuredId;
+                    PrincipalInfo ensured;
+                    if (ensuredQueries.TryGetValue(query, out ensuredId) && (ensured = GetUser(ensuredId)) != null)
+                    {
+                        return ToSearchPrincipal(new[] { ensured });
+                    }
+
                     return notFound;
                 }
 
@@ -224,6 +230,8 @@ namespace App.Principals
                         LogHost.GetLogger().WriteWarning(Guid.Empty, ResourceStrings.eco(), ResourceStrings.fpy(), principal.LoginName, principal.Id.ToString(), ResourceStrings.fpz());
                     }
 
+                    ensuredQueries[query] = principal.Id;
+
                     return new SearchPrincipal()
                     {
                         Status = SPUserQueryResultStatus.Found,
@@ -238,6 +246,8 @@ namespace App.Principals
             catch (Exception exception)
             {
                 LogHost.GetLogger().WriteError(Guid.Empty, ResourceStrings.fqa(), ResourceStrings.fpy(), query, exception.Message);
+                int removed;
+                ensuredQueries.TryRemove(query, out removed);
             }
 
             return notFound;
