@@ -154,7 +154,7 @@ namespace Pelvera.SharePoint.Core
                     string ID = string.Empty;
                     if (CheckScopeExists(scopes, ref errorMessage, searchRulesSettings.Scope, ref ID))
                     {
-                        returnQueryText.Append(" And (" + "Scope".DoubleQuoted() + " = " + searchRulesSettings.Scope.DoubleQuoted() + ")");
+                        returnQueryText.Append((returnQueryText.Length > 0 ? " And (" : "(") + "Scope".DoubleQuoted() + " = " + searchRulesSettings.Scope.DoubleQuoted() + ")");
                     }
                 }
             }
@@ -210,12 +210,12 @@ namespace Pelvera.SharePoint.Core
                     }
                     else
                     {
-                        propertyRules.Append(searchRulesSettings.NoneOfTheseWords);
+                        propertyRules.AppendFormat("NOT({0})", searchRulesSettings.NoneOfTheseWords);
                     }
                 }
                 if (searchRulesSettings.searchScopeLevel == ScopeLevel.CurrentSiteAndSubSite)
                 {
-                    propertyRules.AppendFormat(" AND path:''{0}''",searchRulesSettings.WebUrl);
+                    propertyRules.AppendFormat("{0}path:''{1}''", propertyRules.Length > 0 ? " AND " : string.Empty, searchRulesSettings.WebUrl);
                 }
                 returnQueryText.AppendFormat("{0}", propertyRules.ToString());
 
@@ -306,7 +306,7 @@ namespace Pelvera.SharePoint.Core
                     else if (ms.Count > 1)
                     {
                         anyKeywords.AppendFormat("(");
-                        for (int iRuleCounter = 0; iRuleCounter < ms.Count - 1; iRuleCounter++)
+                        for (int iRuleCounter = 0; iRuleCounter <= ms.Count - 1; iRuleCounter++)
                         {
                             anyKeywords.AppendFormat("{0} {1}", (iRuleCounter > 0) ? " OR " : string.Empty, ms[iRuleCounter].ToString());
                             workString = workString.Replace(ms[iRuleCounter].ToString(), string.Empty);
@@ -377,14 +377,14 @@ namespace Pelvera.SharePoint.Core
                     }
                     else
                     {
-                        query.Append(searchRulesSettings.NoneOfTheseWords);
+                        query.AppendFormat("NOT({0})", searchRulesSettings.NoneOfTheseWords);
                     }
                 }
                 if (searchRulesSettings.searchScopeLevel == ScopeLevel.CurrentSiteAndSubSite)
                 {
                     query.AppendFormat("+path:{0}", searchRulesSettings.WebUrl);
                 }
-                returnQueryText.AppendFormat("{0}'", query.ToString());
+                returnQueryText.AppendFormat("{0}'", Uri.EscapeDataString(query.ToString()));
 
                 if (searchRulesSettings.Rules.Count > 0)
                 {
@@ -551,7 +551,7 @@ namespace Pelvera.SharePoint.Core
                             break;
                         case "!=":
                         case "Does not contain":
-                            internalRule = string.Format("{0}{1}:NOT{2}", strAndOr, propertyInfo.PropertyInternalName, value);
+                            internalRule = string.Format("{0}{1}:NOT({2})", strAndOr, propertyInfo.PropertyInternalName, value);
                             break;
                     }
                 }
@@ -690,7 +690,7 @@ namespace Pelvera.SharePoint.Core
                 }
                 else if (operatorValue == "Contains")
                 {
-                    ruleCondition = string.Format("{0}Contains({1},'{2}')", strAndOr, propertyInfo.PropertyInternalName, value + "*").Quoted();
+                    ruleCondition = string.Format("{0}Contains({1},'{2}')", strAndOr, propertyInfo.PropertyInternalName, (value + "*").DoubleQuoted());
                     displayRule = string.Format("{0} [{1}] {2} {3}", strAndOr, propertyInfo.ToString(), operatorValue, (value).Quoted());
                 }
                 else if (operatorValue == "Does not contain")
