@@ -686,11 +686,13 @@ namespace Pelvera.SharePoint.Core
                         ctx.ExecuteQueryWithIncrementalRetry(4,80);
                         foreach (SharingLinkInfo info in sharingInformation.SharingLinks)
                         {
-                            // The link kind is used as the key, so a second link of the same kind
-                            // throws on Add. That exception is caught below and the dictionary is
-                            // returned with only the entries added so far. A null URL is stored as
-                            // "".
-                            result.Add(info.LinkKind.ToString(), info.Url == null ? "" : info.Url);                       
+                            // The link kind is used as the key, so only the first link of each
+                            // kind is kept and later links of that kind are skipped. A null URL is
+                            // stored as "".
+                            if (!result.ContainsKey(info.LinkKind.ToString()))
+                            {
+                                result.Add(info.LinkKind.ToString(), info.Url == null ? "" : info.Url);
+                            }
                         }
 
                     }
