@@ -49,8 +49,8 @@ namespace Pelvera.SharePoint.Core.OneDrive
         public async System.Threading.Tasks.Task MountAsync(bool isOneDrive)
         {
             var urlInfo = await GetAdminOrPersonalUrlAsync(isOneDrive);
-            AdminUrl = urlInfo.AdminUrl;
-            PersonalUrl = urlInfo.PersonalUrl;
+            AdminUrl = urlInfo?.AdminUrl;
+            PersonalUrl = urlInfo?.PersonalUrl;
         }
 
         public string AdminUrl { get; private set; }
