@@ -50,8 +50,7 @@ namespace Pelvera.SharePoint.Core
         protected bool _implicitAndBehaviour = true;
         protected bool _includeHighDefinitionResults = true;
         /// <summary>
-        /// Not copied in the constructor, so ItemsOnly stays true whatever QuerySettings._itemsOnly
-        /// holds.
+        /// Copied from QuerySettings._itemsOnly in the constructor; true until then.
         /// </summary>
         protected bool _itemsOnly = true;
         protected string _allKeyword = string.Empty;
@@ -64,8 +63,8 @@ namespace Pelvera.SharePoint.Core
         #region PUBLIC CONSTRUCTORS
 
         /// <summary>
-        /// querySettings must not be null, since every field is read from it. Sites, lists and
-        /// folders flags and _queryString are not copied and keep their own defaults.
+        /// querySettings must not be null, since every field is read from it. Sites, lists,
+        /// folders and items flags and the query text (_query) are copied from it as well.
         /// </summary>
         public Query(SPWebCache web, SPSearchService searchservice, QuerySettings querySettings)
         {
@@ -92,6 +91,11 @@ namespace Pelvera.SharePoint.Core
             this._noneOfTheseWords = querySettings._noneOfTheseWords;
             this._phrase = querySettings._phrase;
             this._count = querySettings._count;
+            this._sitesOnly = querySettings._sitesOnly;
+            this._listsOnly = querySettings._listsOnly;
+            this._foldersOnly = querySettings._foldersOnly;
+            this._itemsOnly = querySettings._itemsOnly;
+            this._queryString = querySettings._query;
         }
 
         #endregion
