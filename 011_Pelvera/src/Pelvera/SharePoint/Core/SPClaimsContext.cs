@@ -328,7 +328,7 @@ namespace Pelvera.SharePoint.Core
                             serverRelativeUrl = webCache.ServerRelativeUrl;
                         }
                     }
-                    else
+                    if (string.IsNullOrEmpty(serverRelativeUrl))
                     {
                         // siteUrl is overwritten by the out parameter, so the next iteration
                         // requests the parent.
@@ -688,7 +688,7 @@ namespace Pelvera.SharePoint.Core
                     var formDigest = await CurrentContext.GetFormDigestAsync().ConfigureAwait(false);
                     StringContent content = new StringContent(postDataBuilder.ToString(), Encoding.UTF8, SR.TextXml);
                     content.Headers.Add(SR.SOAPAction, SR.SOAPAction_Value);
-                    content.Headers.Add(SR.ContentType, SR.TextXml);
+                    content.Headers.ContentType.MediaType = SR.TextXml;
                     // Set on the shared default headers, so every later request from
                     // CurrentContext also expects 100-continue.
                     CurrentContext.DefaultRequestHeaders.ExpectContinue = true;
