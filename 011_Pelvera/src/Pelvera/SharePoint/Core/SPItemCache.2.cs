@@ -240,6 +240,7 @@ namespace Pelvera.SharePoint.Core
                             }
                             this.client.Client.AddQuery("$select", fieldInfo.InternalName);
                             var document = await client.GetDocumentAsyncWithRetry($"{parent.ParentWeb.Url.TrimEnd('/')}/_api/Web/Lists(guid'{parent.ContainingList.ID}')/items({id})");
+                            if (document != null)
                             foreach (XPathNavigator row in document.CreateNavigator().Select("//m:properties", SPClaimsContext.DefaultNamespaces))
                             {
                                 fieldValue.Value = row.SelectSingleNode($"d:{fieldInfo.InternalName}/text()", SPClaimsContext.DefaultNamespaces).GetStringValue();
@@ -449,7 +450,7 @@ namespace Pelvera.SharePoint.Core
                     }
                     else
                     {
-                        query = await this.LoadItemAsync(this.parent.ID);
+                        query = await this.LoadItemAsync($"{parent.ParentWeb.Url.TrimEnd('/')}/_api/Web/Lists(guid'{parent.ContainingList.ID}')/items({id})");
                     }
                     if (query != null)
                     {
@@ -494,10 +495,9 @@ namespace Pelvera.SharePoint.Core
                     if (xPathNavigator != null)
                     {
                         var navigator = schemaXml.SelectSingleNode("RoleAssignments");
-                        // The path is relative to the document root, so only
-                        // m:content/m:properties nodes directly under it are matched. When nothing
+                        // Every m:properties node in the response is matched. When nothing
                         // matches, the result is an empty RoleAssignments element.
-                        foreach (XPathNavigator xPathNavigator2 in xPathNavigator.Select("m:content/m:properties", SPClaimsContext.DefaultNamespaces))
+                        foreach (XPathNavigator xPathNavigator2 in xPathNavigator.Select("//m:properties", SPClaimsContext.DefaultNamespaces))
                         {
                             var xmlElement = schemaXml.CreateElement("RoleAssignment");
                             var @string = xPathNavigator2.SelectSingleNode("d:PrincipalId", SPClaimsContext.DefaultNamespaces).GetStringValue();
