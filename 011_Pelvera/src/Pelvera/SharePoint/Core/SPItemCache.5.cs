@@ -121,12 +121,11 @@ namespace Pelvera.SharePoint.Core
                                         continue;
                                     }
 
-                                    // The break only leaves the inner loop. The outer loop goes on
-                                    // to the next row, and every later row is then skipped by the
-                                    // position check, so the effect is the same as stopping.
+                                    // Returning false from the action leaves both loops, so no
+                                    // later row reaches the action.
                                     if (!await action(new SPItemVersionCache(soapItem, soapItem.ContainingList, versionElement, fileRefNode.ChildNodes)))
                                     {
-                                        break;
+                                        return;
                                     }
                                 }
                             }
