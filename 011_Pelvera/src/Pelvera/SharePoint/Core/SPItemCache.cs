@@ -87,14 +87,14 @@ namespace Pelvera.SharePoint.Core
                                         if (element.HasAttribute("_UIVersionString"))
                                         {
                                             // A row without a Modified attribute does not belong
-                                            // to a version; moving the index back one, followed by
-                                            // the increment below, keeps this field's rows in step
-                                            // with the version rows.
-                                            if (metadata != null && metadata.Attributes["Modified"] == null)
+                                            // to a version; skipping past such rows keeps this
+                                            // field's rows in step with the version rows.
+                                            while (metadata != null && metadata.Attributes["Modified"] == null)
                                             {
-                                                metadataIndex--;
+                                                metadataIndex++;
+                                                metadata = (metadataCount > metadataIndex) ? resultMetadata.ChildNodes[metadataIndex] : null;
                                             }
-                                            else if (!await action(metadata, element, field))
+                                            if (!await action(metadata, element, field))
                                             {
                                                 LogDebug.DatabaseLogger.WriteWarning(listItem.ContainingList.ID, "SPItemCache", "GetItemVersionProperties", new string[]
                                                 {
