@@ -132,9 +132,8 @@ namespace Pelvera.SharePoint.Core
                 // The three Boolean results are collected but never examined. A cache that fails
                 // only logs, and mounting still goes on to read the list properties.
                 bool[] results = await Task.WhenAll(CacheFieldsAsync(), CacheViewsAsync(), CacheContentTypesAsync()).ConfigureAwait(continueOnCapturedContext: false);
-                // A failure in either property request is rethrown here and caught below. The
-                // navigator for that document then stays null, and later property getters will
-                // throw.
+                // A failure in either property request is rethrown here, logged below and passed
+                // on to the caller of MountAsync.
                 await Task.WhenAll(listDocumentTask, listFolderDocumentTask).ConfigureAwait(continueOnCapturedContext: false);
                 XPathNavigator listDocumentNavigator = listDocumentTask.Result.CreateNavigator();
                 _listPropertiesNavigator = listDocumentNavigator.SelectSingleNode("List", SPClaimsContext.DefaultNamespaces);
@@ -144,9 +143,9 @@ namespace Pelvera.SharePoint.Core
             }
             catch (AggregateException ae)
             {
-                // Every inner exception counts as handled, so nothing escapes MountAsync. Only
-                // HttpRequestException instances are logged, and all others are dropped without a
-                // record.
+                // Every inner exception counts as handled, so an AggregateException does not
+                // escape MountAsync. Only HttpRequestException instances are logged, and all
+                // others are dropped without a record.
                 ae.Handle(x =>
             {
                 if (x is HttpRequestException)
@@ -162,6 +161,7 @@ namespace Pelvera.SharePoint.Core
             catch (Exception ex)
             {
                 LogService.ActiveLogWriter.WriteError(Guid.Empty, "SPListCache", "MountAsync", ex.Message);
+                throw;
             }
         }
 
