@@ -28,7 +28,7 @@ namespace Pelvera.SharePoint.Core
             ParentWeb = parentList.ParentWeb;
             // Title, ID and url are read eagerly with no availability check, so a missing child
             // node makes construction throw a null reference.
-            this.Title = navigator.SelectSingleNode("defaultView", SPClaimsContext.DefaultNamespaces).Value;
+            this.Title = navigator.SelectSingleNode("title", SPClaimsContext.DefaultNamespaces).Value;
             this.ID = navigator.SelectSingleNode("iD", SPClaimsContext.DefaultNamespaces).Value;
             this.ServerRelativeUrl = navigator.SelectSingleNode("url", SPClaimsContext.DefaultNamespaces).Value;
         }
