@@ -192,6 +192,7 @@ namespace Pelvera.SharePoint.Core
 
         private async Task<SPUserQueryResult> ResolvePrincipalAsync(string value)
         {
+            bool claimed = false;
             try
             {
                 // The exception is caught below, so on this version every miss just returns
@@ -199,19 +200,11 @@ namespace Pelvera.SharePoint.Core
                 if (m_Context.Version == SPVersionFamily.SharePoint2007)
                     throw new NotSupportedException("Resolving user identity against SharePoint 2007 environment is not supported.");
 
-                // Claims the value before any server call, so concurrent or repeated lookups of
-                // the same value reach the server once. A value is never removed from this set, so
-                // after the first attempt, whether it succeeded or failed, every later miss for it
-                // returns NotFound without asking the server again.
-                if (!m_ResolvePrincipalTasks.TryAdd(value, 0))
-                {
-                    return new SPUserQueryResult()
-                    {
-                        Status = SPUserQueryResultStatus.NotFound,
-                        UserId = -1,
-                        PrincipalType = SPPrincipalType.None
-                    };
-                }
+                // Claims the value while its server call runs. The claim is released when the
+                // call finishes, whether it succeeded or failed. A lookup that finds the value
+                // already claimed still asks the server, since EnsureUser and the cache TryAdd
+                // below tolerate a repeated resolve.
+                claimed = m_ResolvePrincipalTasks.TryAdd(value, 0);
 
                 // A new client context is used for each resolve and disposed once it finishes.
                 using (var ctx = m_Context.CreateClientContext())
@@ -246,6 +239,14 @@ namespace Pelvera.SharePoint.Core
             catch (Exception ex)
             {
                 UriCache.Instance.WriteError(Guid.Empty, "SiteUserInformationCache", "ResolvePrincipal", value, ex.Message);
+            }
+            finally
+            {
+                if (claimed)
+                {
+                    int claim;
+                    m_ResolvePrincipalTasks.TryRemove(value, out claim);
+                }
             }
             return new SPUserQueryResult()
             {
