@@ -72,8 +72,8 @@ namespace Pelvera.SharePoint.Core.Teams
                     }
 
                     string json = await TeamContext.CurrentContext.GetResponseStringAsync(url, System.Threading.CancellationToken.None);
-                    // An empty or whitespace reply leaves nextLink unchanged, so on the first
-                    // request paging stops, but on a later one the same link is requested again.
+                    // An empty or whitespace reply clears nextLink, so paging stops whether it
+                    // comes on the first request or on a later one.
                     if (!string.IsNullOrWhiteSpace(json))
                     {
                         dynamic response = JObject.Parse(json);
@@ -97,6 +97,10 @@ namespace Pelvera.SharePoint.Core.Teams
                                 Logger.GetInstance().WriteError(Guid.Empty, nameof(ChannelCache),nameof(GetChannelMessagesAsync)+"-Inner", exc.Message);
                             }
                         }
+                    }
+                    else
+                    {
+                        nextLink = string.Empty;
                     }
 
                     if (string.IsNullOrWhiteSpace(nextLink))
