@@ -125,17 +125,23 @@ namespace Pelvera.SharePoint.Core.Teams
             try
             {
                 string relativeUrl = "beta/groups?$filter=resourceProvisioningOptions/Any(x:x eq 'Team')";
-                var response = await GetResponseStringAsync(relativeUrl, CancellationToken.None);
-                // The raw response is stored before parsing, so TeamsSchemaJson holds the text
-                // even when parsing or building a TeamCache throws afterwards.
-                _teamsSchemaJson = response;
-                dynamic json = JObject.Parse(response);
-                var values = json["value"];
-
-                foreach (var value in values)
+                while (!String.IsNullOrEmpty(relativeUrl))
                 {
-                    TeamCache _newteam = new TeamCache(this, value);
-                    result.Add(_newteam);
+                    var response = await GetResponseStringAsync(relativeUrl, CancellationToken.None);
+                    // The raw response is stored before parsing, so TeamsSchemaJson holds the text
+                    // even when parsing or building a TeamCache throws afterwards.
+                    _teamsSchemaJson = response;
+                    dynamic json = JObject.Parse(response);
+                    var values = json["value"];
+
+                    foreach (var value in values)
+                    {
+                        TeamCache _newteam = new TeamCache(this, value);
+                        result.Add(_newteam);
+                    }
+
+                    string nextLink = (string)json["@odata.nextLink"];
+                    relativeUrl = String.IsNullOrEmpty(nextLink) ? null : new Uri(nextLink).PathAndQuery.TrimStart('/');
                 }
                 
             }
