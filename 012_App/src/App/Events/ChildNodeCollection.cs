@@ -28,13 +28,12 @@ namespace App.Events
             // The grid must be set before the owner adds the node, so the node is bound to its
             // grid when it is inserted.
             item.Grid = owner.Grid;
-            // Read before adding so it can detect the first child appearing under an owner that is
-            // already expanded.
+            // Read before adding so it can detect the first child appearing under the owner.
             bool bHadChildren = owner.HasChildren;
             item.OwnerCollection = this;
             items.Add(item);
             owner.AddChildNode(item);
-            if (!bHadChildren && owner.IsExpanded)
+            if (!bHadChildren && owner.Grid != null && owner.RowIndex >= 0)
             {
                 // The owner row is repainted so its expand glyph appears. Later children do not
                 // trigger this.
