@@ -151,7 +151,10 @@ namespace App.ExportFilters {
                 if (composite != null)
                 {
                     composite = BuildCompositeRule(composite, joinOperator, operatorText, fieldName, fieldType, fieldValue);
-                    query = StringTable.ReadStringAt2488Len14() + composite.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                    if (composite != null)
+                    {
+                        query = StringTable.ReadStringAt2488Len14() + composite.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                    }
                     // An empty join operator ends the chain, so the next rule starts a new filter
                     // rather than joining this one.
                     if (string.IsNullOrEmpty(joinOperator))
@@ -163,7 +166,10 @@ namespace App.ExportFilters {
                 else if ((composite == null) && (expression != null))
                 {
                     composite = BuildCompositeRule(expression, joinOperator, operatorText, fieldName, fieldType, fieldValue);
-                    query = StringTable.ReadStringAt2488Len14() + composite.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                    if (composite != null)
+                    {
+                        query = StringTable.ReadStringAt2488Len14() + composite.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                    }
                 }
                 else if (rule.DisplayRule.Contains(StringTable.ReadStringAt118Len14()))
                 {
@@ -226,7 +232,7 @@ namespace App.ExportFilters {
         /// <summary>
         /// Joins the previous single expression with a new comparison. The first join operator
         /// chooses the bz group and the second chooses xTt9XZ. An unknown join or operator returns
-        /// null, and the caller then applies null to the query's inner text.
+        /// null, and the caller then keeps the query it had.
         /// </summary>
         private static CompositeRule BuildCompositeRule(RuleExpression left, string joinOperator, string operatorText, string fieldName, string fieldType, string fieldValue)
         {
