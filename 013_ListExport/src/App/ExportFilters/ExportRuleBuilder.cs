@@ -209,6 +209,7 @@ namespace App.ExportFilters
                     if (string.Equals(operatorName, StringTable.з(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(operatorName, StringTable.и(), StringComparison.InvariantCultureIgnoreCase))
                     {
                         remainder = remainder.Replace(operatorName, "").Trim();
+                        separatorIndex = 0;
                     }
                     int length = remainder.Length - separatorIndex;
                     value = remainder.Substring(separatorIndex, length);
