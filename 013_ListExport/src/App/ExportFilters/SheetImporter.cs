@@ -134,7 +134,7 @@ namespace App.ExportFilters
                 OleDbDataExport.ContentTable.Rows.Clear();
                 OleDbDataExport.Adapter.Fill(ColIndex, RowIndex, new DataTable[] { OleDbDataExport.ContentTable });
             }
-            else if (OleDbDataExport.FileName.EndsWith(Properties.Resources.OpenXmlFileExtension))
+            else if (!TemplateException && OleDbDataExport.FileName.EndsWith(Properties.Resources.OpenXmlFileExtension))
             {
                 OleDbDataExport.ContentTable.Rows.Clear();
                 if (RowIndex == 1)
