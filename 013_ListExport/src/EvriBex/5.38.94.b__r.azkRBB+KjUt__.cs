@@ -787,7 +787,10 @@ namespace EvriBex
                                 A8vZiZ.hEjtvZ(gj, itemValues[b.ar.abp()] != null ? itemValues[b.ar.abp()].ToString() : "");
                             }
                             // A trailing ';' left by path concatenation is removed.
-                            A8vZiZ.hEjtvZ(gi, physicalPath.TrimEnd(new char[1] { ';' }));
+                            if (fz.FileOptions.ExportPhysicalFile)
+                            {
+                                A8vZiZ.hEjtvZ(gi, physicalPath.TrimEnd(new char[1] { ';' }));
+                            }
                         }
                         string fileReference = GetFileReference(propertyValues);
                         A8vZiZ.hEjtvZ(gh, fileReference);
