@@ -416,11 +416,10 @@ namespace EvriBex {
                         if (string.Equals(principal.StructuralObjectClass, PrincipCount, StringComparison.InvariantCultureIgnoreCase))
                         {
                             GroupPrincipal gPrincipal = (GroupPrincipal)principal;
-                            // A group whose SID is already recorded ends the whole member loop,
-                            // not just this member. The remaining members are not written. The
-                            // finally block still closes the container element.
+                            // A group whose SID is already recorded is skipped. The remaining
+                            // members are still written.
                             if (ADCheckedMembersTestScript.ToString().Contains(gPrincipal.Sid.ToString()))
-                            { CloudNine.AppCore.Core.AppCore.GetLogger().WriteToLog(GENENTPad, ThmbetAlreadyCheckedgroup, principal.Name); return; }
+                            { CloudNine.AppCore.Core.AppCore.GetLogger().WriteToLog(GENENTPad, ThmbetAlreadyCheckedgroup, principal.Name); continue; }
                             // The SID is recorded before recursing, so a group that contains
                             // itself, directly or indirectly, stops at its second visit.
                             ADCheckedMembersTestScript.Append(gPrincipal.Sid.ToString() + Delimitter);
