@@ -29,6 +29,7 @@ namespace EvriBex
             listTemplateId = string.Empty;
             listBaseType = string.Empty;
             modifiedByName = string.Empty;
+            fileTitle = string.Empty;
             try
             {
                 // When this check is false the defaults set above are kept and nothing is logged.
@@ -36,13 +37,12 @@ namespace EvriBex
                 {
                     createdDate = listMetadataDocument.__n0fc594b1c5bd7c30c6eac959();
                     modifiedDate = listMetadataDocument.__nd0fc033fe0615cbd05cb88c8();
-                    // fileName and fileTitle are not reset at the top, so a later throw leaves
-                    // them with earlier values.
+                    // fileName is not reset at the top, so a later throw leaves it with an
+                    // earlier value.
                     fileName = listMetadataDocument.RpBinZ();
                     // Only the last dot splits the name. For example "report.v2.docx" gives the
                     // extension "docx" and the title "report.v2". A name with no dot leaves the
-                    // extension empty and keeps the previous fileTitle, because this method never
-                    // resets fileTitle.
+                    // extension and fileTitle empty.
                     int idx = fileName.LastIndexOf('.');
                     if (idx > -1)
                     {
@@ -553,12 +553,12 @@ namespace EvriBex
             System.Text.StringBuilder refiners = new System.Text.StringBuilder();
             try
             {
-                // The flag is set once, before the loop, and never reset. After the first rule
-                // that finds its property, later unmatched rules no longer report "not found".
+                // The flag is set before each rule, so every unmatched rule reports "not found".
                 bool propertyType = true;
 
                 foreach (ExportRules searchRuleItem in searchRule.SearchRules)
                 {
+                    propertyType = true;
                     // A rule without SubRules is always appended. A rule with SubRules is appended
                     // only when a managed property with the same display name exists and its type
                     // matches.
@@ -724,9 +724,8 @@ namespace EvriBex
                     {
                         __nb4d7df16034c50d179745818.TT5nA ossQuery = new __nb4d7df16034c50d179745818.__n1e4b572e26f5558513a053f3(siteConnection, siteConnection.IMiGnZ());
                         ossQuery.__n67b6264f96358a36a1900d4c(rowLimit);
-                        // The page size here is fixed at 100, and the remainder check below also
-                        // uses 100. The page count divides by the configured RowLimit instead, so
-                        // the two agree only when RowLimit is 100.
+                        // The page size here is fixed at 100. The page count and the remainder
+                        // check below both use the configured RowLimit.
                         ossQuery.UI6UZ(100);
                         ossQuery.EIYs4(GetSearchResultType());
                         qurey = query.ToString();
@@ -815,9 +814,9 @@ namespace EvriBex
                         }
                     }
 
-                    // The last partial page is counted. A total that is an exact multiple of 100,
-                    // or zero, adds nothing.
-                    if (System.Convert.ToInt32(totalRows) % 100 != 0 && totalRows > 0)
+                    // The last partial page is counted. A total that is an exact multiple of
+                    // RowLimit, or zero, adds nothing.
+                    if (System.Convert.ToInt32(totalRows) % System.Convert.ToInt32(allScopes.SearchRuleSettings.RowLimit) != 0 && totalRows > 0)
                     {
                         numberOfrows++;
                     }
