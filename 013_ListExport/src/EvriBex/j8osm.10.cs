@@ -613,7 +613,7 @@ namespace EvriBex
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
                     ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, lYCbiZ, li, SYKVk,
-                        lp, VQ4KzZ, lu, lw, lv, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky);
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
