@@ -596,21 +596,23 @@ namespace EvriBex {
                                     // without that marker gives LastIndexOf of -1 and Substring
                                     // throws, which ends the loop through the outer catch.
                                     this.packagePath = this.packagePath.Substring(0, this.packagePath.LastIndexOf(bg.adk())) + bg.adl() + partNo.ToString() + bg.adm();
-                                    // The previous archive is not disposed here, and a new archive
-                                    // opened on the same part name in Update mode adds to whatever
-                                    // that file already holds.
+                                    // The previous archive is disposed here so its entries are
+                                    // written, and a new archive opened on the same part name in
+                                    // Update mode adds to whatever that file already holds.
+                                    this.archive.Dispose();
                                     this.archive = ZipFile.Open(this.packagePath, ZipArchiveMode.Update);
+                                    packageLength = 0;
                                 }
 
                                 this.archive.CreateEntryFromFile(exportedFilePath, finalPathLenghtCheck, CompressionLevel.Optimal);
+                                long addedLength = new FileInfo(exportedFilePath).Length;
                                 // Each file is deleted from staging right after it is added, so a
                                 // failure partway leaves only the files not yet packed.
                                 a.k.JDuol(exportedFilePath);
 
-                                // The size is read from disk after every entry, and this only
-                                // changes on disk once the archive writes to it, so the part-size
-                                // check uses whatever length the file currently has.
-                                FileInfo packageInfo = new FileInfo(this.packagePath); packageLength = packageInfo.Length;
+                                // The archive only writes to disk when disposed, so the part-size
+                                // check uses the total length of the files added to this part.
+                                packageLength += addedLength;
                             }
                         }
                     }
@@ -671,10 +673,9 @@ namespace EvriBex {
                                 a.l.lDpGfZ(parentFolder);
                             }
 
-                            // The package dates saved by the previous write are passed here, and
-                            // the dates for this item are stored only afterwards. Each call
-                            // therefore stamps the previous item's dates.
-                            result = this.owner.pf(filePath, sourceFileObject, this.packageCreatedDate, this.packageModifiedDate, null);
+                            // The dates for this item are passed here, and are stored as the
+                            // package dates afterwards.
+                            result = this.owner.pf(filePath, sourceFileObject, createdDate, modifiedDate, null);
 
                             if (result)
                             {
