@@ -60,6 +60,7 @@ namespace EvriBex
                     else if (filterQuery.Contains(b.f.bj(filterQuery)))
                     {
                         string[] array = filterQuery.Split(b.f.buUAz(), System.StringSplitOptions.RemoveEmptyEntries);
+                        this.jr = new System.Collections.Generic.List<b.i>();
                         int i = 0;
                         foreach (ExportRules exportRule in rules)
                         {
@@ -70,9 +71,7 @@ namespace EvriBex
                             if (!array[i].Contains(exportRule.InternalRule.TrimEnd(charArray)))
                             {
                                 i++;
-                                // jr is created again here, so only the group that was closed last
-                                // is kept.
-                                this.jr = new System.Collections.Generic.List<b.i>();
+                                // Each closed group is added to jr.
                                 if (booleanExpression != null)
                                 {
                                     this.jr.Add(booleanExpression);
@@ -90,17 +89,25 @@ namespace EvriBex
                         {
                             this.jr.Add(booleanExpression);
                         }
-                        // When there are two groups, they are joined with the operator chosen in
-                        // INMlK, either cp or co. Only jr[0] and jr[1] are used.
+                        else if (this.jr.Count > 1 && parserTree != null)
+                        {
+                            this.jr.Add(parserTree);
+                        }
+                        // When there are two or more groups, they are joined in order with the
+                        // operator chosen in INMlK, either cp or co.
                         if (this.jr.Count > 1)
                         {
-                            if (string.Equals(b.f.INMlK, bg.aop()))
+                            booleanExpression = this.jr[0];
+                            for (int k = 1; k < this.jr.Count; k++)
                             {
-                                booleanExpression = b.i.cp(this.jr[0], this.jr[1]);
-                            }
-                            else
-                            {
-                                booleanExpression = b.i.co(this.jr[0], this.jr[1]);
+                                if (string.Equals(b.f.INMlK, bg.aop()))
+                                {
+                                    booleanExpression = b.i.cp(booleanExpression, this.jr[k]);
+                                }
+                                else
+                                {
+                                    booleanExpression = b.i.co(booleanExpression, this.jr[k]);
+                                }
                             }
                             this.clImz = bg.aoq() + booleanExpression.C0xxtZ() + bg.aor();
                         }
@@ -264,21 +271,19 @@ namespace EvriBex
             bool bProceed = true;
             if (hg.Contains(bg.anz()))
             {
-                double fAppVersion = 0;
-                // A version string that cannot be parsed leaves 0. For example, "1.2.3" does not
-                // parse as a double, so it counts as 0.
-                double.TryParse(LEjUr, out fAppVersion);
+                System.Version appVersion;
+                // A version string that cannot be parsed counts as 0.0.
+                if (!System.Version.TryParse(LEjUr, out appVersion))
+                {
+                    appVersion = new System.Version(0, 0);
+                }
 
                 int intModify = System.DateTime.Compare(dt, je);
 
                 if (intModify < 0 || intModify == 0)
                 {
-                    double fItemVersion = 0;
-                    double.TryParse(vn.ToString(), out fItemVersion);
-
-                    // If the version cannot be parsed it is treated as 0, so it passes this test
-                    // and the version is skipped.
-                    if (fAppVersion >= fItemVersion)
+                    // A version no higher than the stored app version is skipped.
+                    if (appVersion >= vn)
                     {
                         return false;
                     }
