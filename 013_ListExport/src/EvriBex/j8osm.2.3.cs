@@ -24,9 +24,9 @@ namespace EvriBex
 				#region Variable Declaration
 
 				//Stream objject which is used to create an empty file and set the file to be downloaded.
-				Stream objNewFileStream;
+				Stream objNewFileStream = null;
 
-				BinaryWriter bnyFileStreamW;
+				BinaryWriter bnyFileStreamW = null;
 
 				#endregion
 
@@ -121,6 +121,14 @@ namespace EvriBex
 				}
 				finally
 				{
+					if (null != bnyFileStreamW)
+					{
+						bnyFileStreamW.Close();
+					}
+					else if (null != objNewFileStream)
+					{
+						objNewFileStream.Close();
+					}
 					if (null != tc.YPqf0Z)
 					{
 						tc.AkYR6();
