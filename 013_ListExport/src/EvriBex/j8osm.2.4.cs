@@ -604,8 +604,7 @@ namespace EvriBex
                             dq = saveDirectory;
                             Lrplb();
                             // With exactly one item rule, ExportIfRuleSatisfied is forced on in
-                            // the shared settings. The change persists into later calls and into
-                            // the folder block below.
+                            // the shared settings. The change persists into later calls.
                             if (hc.ItemMetadataRules.Count == 1)
                             {
                                 hc.ItemRuleSettings.ExportIfRuleSatisfied = true;
@@ -744,9 +743,9 @@ namespace EvriBex
                         E1WXf = tempList;
                         dq = saveDirectory;
                         Lrplb();
-                        if (hc.ItemMetadataRules.Count == 1)
+                        if (hc.FolderMetadataRules.Count == 1)
                         {
-                            hc.ItemRuleSettings.ExportIfRuleSatisfied = true;
+                            hc.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         }
                         if (hc.FolderRuleSettings.ApplyExportCondition && hc.FolderMetadataRules.Count > 0
                             && hc.FolderRuleSettings.ExportIfRuleSatisfied)
