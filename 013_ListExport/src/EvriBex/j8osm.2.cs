@@ -740,10 +740,10 @@ namespace EvriBex
         {
             bool export = false;
             oa(folder);
-            // This checks hh but clears hi. The rule check below uses hh.
+            // When io is set, hh is cleared so that the folder rules are still applied.
             if (io && hh)
             {
-                hi = false;
+                hh = false;
             }
             try
             {
