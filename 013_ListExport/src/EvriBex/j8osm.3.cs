@@ -52,7 +52,7 @@ namespace EvriBex
                 if (webs.Count > 0)
                 {
                     ia = exportPath;
-                    foreach (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo in sites.Fi3xsZ())
+                    foreach (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo in webs)
                     {
                         try
                         {
