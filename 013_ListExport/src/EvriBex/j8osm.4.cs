@@ -43,7 +43,7 @@ namespace EvriBex
                     // For SOAP faults, the detail element carries the server's own error text,
                     // which is often more specific than the exception message. It is logged
                     // together with the message.
-                    xmw2z = soapException.Detail.Value;
+                    xmw2z = soapException.Detail.InnerText;
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.azs(), bg.azt(), new object[]
                     {
                         url,
@@ -646,9 +646,8 @@ namespace EvriBex
                                                             if (hw.Metadata.OverwriteMetadataFile)
                                                             {
                                                                 {
-                                                                    // This is CreateNew even though the file exists, so
-                                                                    // with this option the open throws. The exception is
-                                                                    // caught below, and its message is stored in iq.
+                                                                    // CreateNew with the overwrite flag set makes the
+                                                                    // writer replace the existing file.
                                                                     A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
                                                                     ph(list);
                                                                 }
