@@ -37,6 +37,7 @@ namespace EvriBex
                     // texts, in order.
                     string[] groups = condition.Split(b.x.buUAz(), StringSplitOptions.RemoveEmptyEntries);
                     int groupIndex = 0;
+                    he = new List<b.o>();
                     foreach (ExportRules rulesEntry in rules)
                     {
                         // A rule belongs to the current group while that group's text contains the
@@ -57,9 +58,8 @@ namespace EvriBex
                             // finished group, or a lone rule if no group was built, is stored in
                             // he before the state is reset.
                             groupIndex++;
-                            // he is recreated here, so it keeps only the most recently finished
-                            // group at each group boundary.
-                            he = new List<b.o>();
+                            // he is created once before the loop, so it keeps every finished
+                            // group in order.
                             if (currentGroup != null)
                             {
                                 he.Add(currentGroup);
@@ -83,8 +83,12 @@ namespace EvriBex
                     {
                         he.Add(currentGroup);
                     }
+                    else if (he.Count > 1 && currentRule != null)
+                    {
+                        he.Add((b.o)currentRule);
+                    }
 
-                    // With two or more stored parts, the first two are joined. INMlK decides the
+                    // With two or more stored parts, all of them are joined in order. INMlK decides the
                     // method: nq when it matches Ә, np otherwise.
                     if (he.Count > 1)
                     {
@@ -93,10 +97,18 @@ namespace EvriBex
                         if (string.Equals(b.x.INMlK, b.ar.Ә()))
                         {
                             currentGroup = b.o.nq(he[0], he[1]);
+                            for (int i = 2; i < he.Count; i++)
+                            {
+                                currentGroup = b.o.nq(currentGroup, he[i]);
+                            }
                         }
                         else
                         {
                             currentGroup = b.o.np(he[0], he[1]);
+                            for (int i = 2; i < he.Count; i++)
+                            {
+                                currentGroup = b.o.np(currentGroup, he[i]);
+                            }
                         }
                         // The combined expression is wrapped in the opening and closing text from
                         // ә and Ө before it is stored in clImz.
@@ -552,6 +564,7 @@ namespace EvriBex
                         int openIndex = rulesEntry.InternalRule.IndexOf(b.ar.р());
                         int closeIndex = rulesEntry.InternalRule.IndexOf(b.ar.ќ());
                         string fieldName = rulesEntry.InternalRule.Substring(openIndex + 1, closeIndex - (openIndex + 1)).Trim();
+                        string prefix = openIndex > 0 ? rulesEntry.InternalRule.Substring(0, openIndex) : string.Empty;
                         // Only rules that contain the date-range marker are rewritten. Any other
                         // non-empty rule is appended unchanged.
                         if (rulesEntry.InternalRule.Contains(b.ar.ў()))
@@ -575,7 +588,7 @@ namespace EvriBex
                                 // A range becomes a start and end pair built from the two dates lq
                                 // returns. ToShortDateString follows the current culture, so the
                                 // resulting text depends on the machine's culture settings.
-                                string rule = b.ar.р() + fieldName +
+                                string rule = prefix + b.ar.р() + fieldName +
                                     b.ar.Ґ() + startDate.ToShortDateString() +
                                     b.ar.ґ() + fieldName + b.ar.Ғ() +
                                     endDate.ToShortDateString() + b.ar.љ();
@@ -587,7 +600,7 @@ namespace EvriBex
                             {
                                 lq(DateRangeEnum.WithinThisMonth, out startDate,
                                    out endDate);
-                                string rule = b.ar.р() + fieldName +
+                                string rule = prefix + b.ar.р() + fieldName +
                                     b.ar.Ґ() + startDate.ToShortDateString() +
                                     b.ar.ґ() + fieldName + b.ar.Ғ() +
                                     endDate.ToShortDateString() + b.ar.љ();
@@ -599,7 +612,7 @@ namespace EvriBex
                             {
                                 lq(DateRangeEnum.WithinLastWeek, out startDate,
                                    out endDate);
-                                string rule = b.ar.р() + fieldName +
+                                string rule = prefix + b.ar.р() + fieldName +
                                     b.ar.Ґ() + startDate.ToShortDateString() +
                                     b.ar.ґ() + fieldName + b.ar.Ғ() +
                                     endDate.ToShortDateString() + b.ar.љ();
@@ -611,7 +624,7 @@ namespace EvriBex
                             {
                                 lq(DateRangeEnum.WithinLastMonth, out startDate,
                                    out endDate);
-                                string rule = b.ar.р() + fieldName +
+                                string rule = prefix + b.ar.р() + fieldName +
                                     b.ar.Ґ() + startDate.ToShortDateString() +
                                     b.ar.ґ() + fieldName + b.ar.Ғ() +
                                     endDate.ToShortDateString() + b.ar.љ();
@@ -625,7 +638,7 @@ namespace EvriBex
                                    out endDate);
                                 // Single-day ranges use only the end date, with a single
                                 // comparison, instead of a start and end pair.
-                                string rule = b.ar.р() + fieldName +
+                                string rule = prefix + b.ar.р() + fieldName +
                                     b.ar.қ() + endDate.ToShortDateString() +
                                     b.ar.љ();
                                 rulesEntry.InternalRule = rule;
@@ -636,7 +649,7 @@ namespace EvriBex
                             {
                                 lq(DateRangeEnum.ChangedOnYesterday, out startDate,
                                    out endDate);
-                                string rule = b.ar.р() + fieldName +
+                                string rule = prefix + b.ar.р() + fieldName +
                                     b.ar.қ() + endDate.ToShortDateString() +
                                     b.ar.љ();
                                 rulesEntry.InternalRule = rule;
@@ -647,7 +660,7 @@ namespace EvriBex
                             {
                                 lq(DateRangeEnum.LastOneWeek, out startDate,
                                    out endDate);
-                                string rule = b.ar.р() + fieldName +
+                                string rule = prefix + b.ar.р() + fieldName +
                                     b.ar.Ґ() + startDate.ToShortDateString() +
                                     b.ar.ґ() + fieldName + b.ar.Ғ() +
                                     endDate.ToShortDateString() + b.ar.љ();
@@ -659,7 +672,7 @@ namespace EvriBex
                             {
                                 lq(DateRangeEnum.LastTwoWeek, out startDate,
                                    out endDate);
-                                string rule = b.ar.р() + fieldName +
+                                string rule = prefix + b.ar.р() + fieldName +
                                     b.ar.Ґ() + startDate.ToShortDateString() +
                                     b.ar.ґ() + fieldName + b.ar.Ғ() +
                                     endDate.ToShortDateString() + b.ar.љ();
