@@ -353,9 +353,9 @@ namespace EvriBex
                                     // input, so the condition then compares against an empty
                                     // quoted value.
                                     string approvalStatus = this.MapApprovalStatus(subRules.Value);
-                                    // This branch uses SubRules.Relation, not relation, so the or
-                                    // marker is not added here.
-                                    condition = subRules.Relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(approvalStatus);
+                                    // This branch uses relation, so the or marker is added here
+                                    // as in the other branches.
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(approvalStatus);
                                 }
                                 else if ((subRules.DisplayName.ToLower() == b.ar.ё()) && (subRules.Type == b.ar.vn()))
                                 {
