@@ -716,16 +716,16 @@ namespace EvriBex
                             if (SPListXExporter.Instance.JobMode != 1 && (int)exportOptions.Scope.SpecifiedVersions.MaximumVersions > 1)
                             {
                                 //if version are considered we are updating version details with actual file size. 
-                                size = binaryWriter.BaseStream.Length;
+                                size = ConvertToMegaBytes(binaryWriter.BaseStream.Length);
                                 if (copyFileProp != null)
                                 {
                                     if (copyFileProp.ItemDataValues.ContainsKey(XMLConstants.SIZE))
                                     {
-                                        copyFileProp.ItemDataValues[XMLConstants.SIZE] = size;
+                                        copyFileProp.ItemDataValues[XMLConstants.SIZE] = binaryWriter.BaseStream.Length;
                                     }
                                     else
                                     {
-                                        copyFileProp.ItemDataValues.Add(XMLConstants.SIZE, size);
+                                        copyFileProp.ItemDataValues.Add(XMLConstants.SIZE, binaryWriter.BaseStream.Length);
                                     }
                                 }
                             }
