@@ -507,9 +507,16 @@ namespace EvriBex
 					{
 						string value = field.Vkdgi().Attributes[bg.avo()].Value;
 						// The attribute holds a numeric culture LCID. An unknown or non-numeric
-						// value throws, and the outer catch then skips writing this cell.
-						CultureInfo cultureInfo = new CultureInfo(Convert.ToInt32(value));
-						currencySymbol = cultureInfo.NumberFormat.CurrencySymbol;
+						// value leaves the symbol empty, and the cell is still written.
+						try
+						{
+							CultureInfo cultureInfo = new CultureInfo(Convert.ToInt32(value));
+							currencySymbol = cultureInfo.NumberFormat.CurrencySymbol;
+						}
+						catch (Exception)
+						{
+							currencySymbol = string.Empty;
+						}
 					}
 					A8vZiZ.ButXn(currencySymbol + bg.Ұ() + column.wu.ToString());
 				}
