@@ -626,10 +626,10 @@ namespace EvriBex {
                 E1WXf = displayName;
                 ku = folderPath;
                 Lrplb();
-                // This check reads the item rule count, not the folder rule count, and what it
-                // changes is the item setting.
-                if (hw.ItemMetadataRules.Count == 1) {
-                    hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
+                // This check reads the folder rule count, and what it changes is the folder
+                // setting.
+                if (hw.FolderMetadataRules.Count == 1) {
+                    hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
                 }
                 if (hw.FolderRuleSettings.ApplyExportCondition && hw.FolderMetadataRules.Count > 0 && hw.FolderRuleSettings.ExportIfRuleSatisfied) {
                     wknLd(hw.FolderMetadataRules, hf, true);
