@@ -135,7 +135,7 @@ namespace EvriBex
                                     }
                                     else if (subRule.Operator == bg.bgx())
                                     {
-                                        condition = subRule.Relation + bg.bgy() + subRule.InternalName + bg.bgs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.bgz() + subRule.Value + bg.bha());
+                                        condition = subRule.Relation + bg.bgy() + subRule.InternalName + bg.bgs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value) + bg.Ќ();
                                     }
                                     else if (subRule.Type == bg.alj())
                                     {
@@ -239,6 +239,7 @@ namespace EvriBex
             }
             catch (Exception ex)
             {
+                umLokZ = false;
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhl(), ex.Message);
             }
         }
@@ -443,6 +444,7 @@ namespace EvriBex
             }
             catch (Exception ex)
             {
+                umLokZ = false;
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhh(), ex.Message);
             }
         }
