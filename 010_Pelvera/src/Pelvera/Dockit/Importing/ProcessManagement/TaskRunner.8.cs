@@ -868,6 +868,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// </summary>
         private void GetNTFSPermissionsAndAssign(RemoteObjectDetails remoteObject, string sourcepath, List<MappingUsers> usersList, ref string errorMessage)
         {
+            Microsoft.SharePoint.Client.List versionedList = null;
             try
             {
                 bool isNewFile = false;
@@ -915,6 +916,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 spList.Update();
 
                 clientContext.ExecuteQuery();
+                versionedList = spList;
 
                 // When no permission mappings exist, no levels can match, so no user is added to
                 // dicRoles and nothing is assigned.
@@ -1057,6 +1059,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             catch (Exception ex)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.LogFolderName, Resources.NTFSAsVersionErrorMessage, ex.Message);
+            }
+            finally
+            {
+                // Versioning is restored from the list settings even when no user got a level.
+                RestoreVersioning(versionedList, Resources.LogFolderName, Resources.NTFSAsVersionErrorMessage);
             }
         }
 
