@@ -683,12 +683,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				{
 					if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
 					{
-						// The cache is keyed by the raw content string, which is case-sensitive
-						// and not trimmed, so "A:x" and "a:x" resolve separately.
-						if (_lobIDCacheHandler != null && _lobIDCacheHandler.ContainsKey(content))
+						// The cache is keyed by web, list, field and the raw content string, which is
+						// case-sensitive and not trimmed, so "A:x" and "a:x" resolve separately.
+						string cacheKey = _destinationList.GetWeb().GetUrl() + "\n" + _destinationList.GetListID().ToString() + "\n" + field.GetInternalName() + "\n" + content;
+						if (_lobIDCacheHandler != null && _lobIDCacheHandler.ContainsKey(cacheKey))
 						{
 							//Get it from the cache itself and return
-							cachedLobValue = _lobIDCacheHandler[content];
+							cachedLobValue = _lobIDCacheHandler[cacheKey];
 							compiledValue = cachedLobValue.CompiledValue;
 							details = cachedLobValue.Details;
 							Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Pelvera.Windows.Application.Logging.LogModule.HU.GetValue(), Pelvera.Windows.Application.Logging.LogCategory.G.GetValue(), new object[] {
@@ -728,9 +729,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								}
 								// Guards against a duplicate key, so Add cannot throw if the same
 								// content was cached in the meantime.
-								if (_lobIDCacheHandler != null && !(_lobIDCacheHandler.ContainsKey(content)))
+								if (_lobIDCacheHandler != null && !(_lobIDCacheHandler.ContainsKey(cacheKey)))
 								{
-									_lobIDCacheHandler.Add(content, new LobIDCache(compiledValue, details));
+									_lobIDCacheHandler.Add(cacheKey, new LobIDCache(compiledValue, details));
 								}
 							}
 							else
