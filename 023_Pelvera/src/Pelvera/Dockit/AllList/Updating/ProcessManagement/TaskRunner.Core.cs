@@ -661,12 +661,14 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     {
                         #region --Check cache--
 
-                        // The cache is keyed by the exact content string, including case and
-                        // whitespace, so "A:1" and "a:1" are looked up separately. Only successful
-                        // lookups are cached, so failures are retried every time.
-                        if ((_lobIDCacheHandler != null) && _lobIDCacheHandler.ContainsKey(content))
+                        // The cache is keyed by server, list, field and the exact content string,
+                        // including case and whitespace, so "A:1" and "a:1" are looked up
+                        // separately. Only successful lookups are cached, so failures are retried
+                        // every time.
+                        string cacheKey = _destinationList.DestinationRequestManager.DestinationServerName0 + "\n" + _destinationList.ListID.ToString() + "\n" + field.FieldInternalName + "\n" + content;
+                        if ((_lobIDCacheHandler != null) && _lobIDCacheHandler.ContainsKey(cacheKey))
                         {
-                            cacheValue = _lobIDCacheHandler[content];
+                            cacheValue = _lobIDCacheHandler[cacheKey];
 
                             compiledValue = cacheValue.CompiledValue;
                             details = cacheValue.Details;
@@ -704,9 +706,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     _lobIDCacheHandler = new Dictionary<string, LobIDCache>();
                                 }
 
-                                if ((_lobIDCacheHandler != null) && (!_lobIDCacheHandler.ContainsKey(content)))
+                                if ((_lobIDCacheHandler != null) && (!_lobIDCacheHandler.ContainsKey(cacheKey)))
                                 {
-                                    _lobIDCacheHandler.Add(content, new LobIDCache(compiledValue, details));
+                                    _lobIDCacheHandler.Add(cacheKey, new LobIDCache(compiledValue, details));
                                 }
                             }
                             else
