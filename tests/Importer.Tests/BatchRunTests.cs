@@ -3,6 +3,7 @@ using System.Data;
 using System.IO;
 using System.Linq;
 using DocumentTools;
+using Microsoft.SharePoint.Client.StandIn;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.Dockit.Importing.ProcessManagement;
 using Xunit;
@@ -35,6 +36,29 @@ namespace Importer.Tests
 
             Assert.Equal("the plan", _site.FileText(ImporterSite.LibraryUrl + "/Plans/plan.txt"));
             Assert.Equal("some notes", _site.FileText(ImporterSite.LibraryUrl + "/notes.txt"));
+        }
+
+        /// <summary>
+        /// An entry for a folder of another library whose name starts with the first entry's library name is not put
+        /// into the first library (the runner's kept connection is not reused for it).
+        /// </summary>
+        [Fact]
+        public void EntryForAFolderOfASiblingLibraryIsNotImportedIntoTheFirstLibrary()
+        {
+            SiteStore.CreateList(SiteStore.EnsureWeb(_site.SiteUrl, "Importer", "TEST\\admin"), ImporterSite.LibraryTitle + "2", 101);
+            string plan = _site.SourceFile("plans/plan.txt", "the plan");
+            string notes = _site.SourceFile("notes/notes.txt", "some notes");
+            string batch = Path.Combine(_site.Root, "batch.csv");
+            ImporterSite.WriteEntries(batch, new[] { plan, _site.LibraryFullUrl }, new[] { notes, _site.LibraryFullUrl + "2/Sub" });
+            TaskSettings task = _site.NewTask("Sibling1", TaskTypeValue.ContentImport);
+            task.BatchFile.BatchFileName = batch;
+            Assert.True(task.Save(true));
+
+            _site.Run("Sibling1", TaskTypeValue.ContentImport);
+
+            Assert.Equal("the plan", _site.FileText(ImporterSite.LibraryUrl + "/plan.txt"));
+            Assert.False(_site.FolderExists(ImporterSite.LibraryUrl + "/2"));
+            Assert.Null(_site.FileText(ImporterSite.LibraryUrl + "/2/Sub/notes.txt"));
         }
 
         /// <summary>
