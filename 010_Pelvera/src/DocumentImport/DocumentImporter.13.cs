@@ -956,10 +956,10 @@ namespace DocumentImport
                             FileSystemRights fsRights = (FileSystemRights)Enum.Parse(typeof(FileSystemRights), permissionName, true);
                             if (NTFSMappingFields.IncludeLowerPermissions())
                             {
-                                // Comparison uses the numeric enum value. With lower permissions
-                                // included, every configured right up to the account's value maps;
-                                // otherwise only an exact value match maps.
-                                if (fsRights.CompareTo(MaxAccesRights) <= 0)
+                                // With lower permissions included, every configured right whose
+                                // flags are all contained in the account's rights maps; otherwise
+                                // only an exact value match maps.
+                                if ((MaxAccesRights & fsRights) == fsRights)
                                 {
                                     TmpRightsList.AddRange(objMapSwith.Destination.Split(','));
                                 }
