@@ -448,7 +448,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // character.
                 if (csvSeparator == string.Empty)
                     csvSeparator = VL.br.xj();
-                using (FileStream fs = new FileStream(filePath, FileMode.OpenOrCreate))
+                using (FileStream fs = new FileStream(filePath, FileMode.Create))
                 {
                     // The file is written as UTF-16 with a byte order mark. StreamReader in the
                     // reading methods detects that mark.
