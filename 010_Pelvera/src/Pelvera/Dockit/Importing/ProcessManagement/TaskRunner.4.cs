@@ -747,9 +747,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             if (systemUserID == GlobalConstants.SYSTEMUSERNOTFOUND || systemUserID == GlobalConstants.NOTSPECIFIED)
                             {
                                 // The choice between the current-user alternate and an explicit
-                                // alternate login is read from the Created By alternate type
+                                // alternate login is read from the Modified By alternate type
                                 // setting. The login itself comes from the Modified By alternate.
-                                if (_mappingSettings.MetadataSettings.AlternateFolderCreatedByType == AlternatevlaueType.SharePointDefault)
+                                if (_mappingSettings.MetadataSettings.AlternateFolderModifiedByType == AlternatevlaueType.SharePointDefault)
                                 {
                                     sWarningOrError = Constants.ALTERNATEVALUE + _userName + Constants.MODIFIEDBYCOLUMNUSED;
                                     isWarning = true;
