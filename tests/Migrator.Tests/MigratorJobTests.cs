@@ -252,6 +252,28 @@ namespace Migrator.Tests
                 " " + XPlicaList.UpToVersion10Files_DMM + "='' " + XPlicaList.SourceNumberOfVersions + "='1.0'/>";
         }
 
+        // A run writes its migrated-items file (TaskRunnerCore15) over the one of an earlier run: when its table holds
+        // fewer items than that file (lines the reload could not read are skipped), nothing of the longer file stays.
+        [Fact]
+        public void RunWritesItsMigratedItemsFileWhole()
+        {
+            string itemsFile = Path.Combine(folder, "ImportedItemDetails.csv");
+            WriteMigratedItems(itemsFile, "http://dst/Docs/a.docx", "http://dst/Docs/b.docx", "http://dst/Docs/c.docx");
+            WriteMigratedItems(itemsFile, "http://dst/Docs/a.docx");
+
+            Assert.Equal(2, File.ReadAllLines(itemsFile).Length);
+        }
+
+        private void WriteMigratedItems(string itemsFile, params string[] destinations)
+        {
+            TaskRunnerCore runner = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+            runner._taskType = br.td();
+            typeof(TaskRunnerCore).GetMethod("CreateMigratedItemsTable", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(runner, null);
+            foreach (string destination in destinations)
+                runner.AddImportedItems(destination, DateTime.Now, folder, "1.0");
+            runner.WriteImportedItems(folder, itemsFile);
+        }
+
         // Job 4: the CSV lookup file gives the metadata of each file-system path that is imported.
         [Fact]
         public void MetadataLookupFileGivesTheMetadataOfEachPath()
