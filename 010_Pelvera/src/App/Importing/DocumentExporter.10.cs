@@ -119,12 +119,12 @@ namespace App.Importing
                                         if (m_predefinedMappingExistingPermission)
                                         {
                                             // With existing-permission mapping on, every mapping
-                                            // whose rights value is at or below the source rights
+                                            // whose rights flags are all held by the source rights
                                             // applies. For example, a source of FullControl also
                                             // collects the Read and Modify mappings. Otherwise
                                             // only an exact match counts. The comparison is
-                                            // numeric on the flag values.
-                                            if (source >= rights2)
+                                            // on the flags, not on their numeric values.
+                                            if ((source & rights2) == rights2)
                                                 MappedRoleBindingTypes.AddRange(permissions.Destination.Split(','));
                                         }
                                         else if (source == rights2)
