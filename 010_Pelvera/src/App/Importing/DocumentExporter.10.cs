@@ -140,8 +140,9 @@ namespace App.Importing
                                 if (MappedRoleBindingTypes.Count > 0)
                                 {
                                     // Distinct stops a role that comes from several mappings from
-                                    // being bound twice.
-                                    foreach (string item in MappedRoleBindingTypes.Distinct().ToList())
+                                    // being bound twice. Names are trimmed because Split(',') keeps
+                                    // spaces.
+                                    foreach (string item in MappedRoleBindingTypes.Select(r => r.Trim()).Distinct().ToList())
                                     {
                                         RoleDefinition oRoleDefinition = null;
                                         if (SharePointWeb.TryGetRoleDefinition(item, ref oRoleDefinition))
