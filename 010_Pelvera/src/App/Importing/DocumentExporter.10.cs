@@ -348,9 +348,8 @@ namespace App.Importing
 
         }
         /// <summary>
-        /// Site, List and Folder levels break inheritance on one object but add the assignments to
-        /// objListItem. Only the Item level writes the bindings to the object whose inheritance it
-        /// broke.
+        /// Each level breaks inheritance on its object (web, list, folder item or item) and adds the
+        /// assignments to that object.
         /// </summary>
         private void ApplyRoleAssignments(ListTarget SharepointSite, ListItem objListItem, Dictionary<Principal, RoleDefinitionBindingCollection> CollectionUserRoles, bool isGetFileByURl, ref string _error)
         {
@@ -379,7 +378,7 @@ namespace App.Importing
                         objListItem.ParentList.ParentWeb.BreakRoleInheritance(false, false);
                         foreach (var item in CollectionUserRoles)
                         {
-                            objListItem.RoleAssignments.Add(item.Key, item.Value);
+                            objListItem.ParentList.ParentWeb.RoleAssignments.Add(item.Key, item.Value);
                         }
                         objListItem.ParentList.ParentWeb.Update();
                         break;
@@ -388,7 +387,7 @@ namespace App.Importing
                         objListItem.ParentList.BreakRoleInheritance(false, false);
                         foreach (var item in CollectionUserRoles)
                         {
-                            objListItem.RoleAssignments.Add(item.Key, item.Value);
+                            objListItem.ParentList.RoleAssignments.Add(item.Key, item.Value);
                         }
                         objListItem.ParentList.Update();
                         break;
