@@ -557,11 +557,15 @@ namespace App.Importing {
                         retImportResult.Category = uploadIstException.Message;
                         retImportResult.Tag = ImportMessages.FailedWhileMigrating();
                     }
-                    // On SharePoint 2010 only success overwrites the result; a false return
-                    // without an exception leaves priority and tag at their defaults.
+                    // On SharePoint 2010 a false return without an exception is reported as a
+                    // failure, as a thrown one is.
                     if (isUploadSucceeded) {
                         retImportResult.Priority = 1;
                         retImportResult.Tag = ImportMessages.BigFileUploadedAsMinorVersion();
+                    }
+                    else {
+                        retImportResult.Priority = -1;
+                        retImportResult.Tag = ImportMessages.FailedWhileMigrating();
                     }
                 }
                 #endregion
@@ -569,6 +573,10 @@ namespace App.Importing {
                 else {
                     try {
                         isUploadSucceeded = uploadResult.UploadFile(fileStream, uploadFileName);
+                        if (!isUploadSucceeded) {
+                            retImportResult.Priority = -1;
+                            retImportResult.Tag = ImportMessages.FailedWhileMigrating();
+                        }
                     }
                     catch (Exception uploadIstEx) {
                         isUploadSucceeded = false;
