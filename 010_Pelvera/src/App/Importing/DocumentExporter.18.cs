@@ -173,9 +173,9 @@ namespace App.Importing
                 }
                 catch (System.Web.Services.Protocols.SoapException soapEx)
                 {
-                    // SOAP faults are logged with their detail node value. Any other exception is
-                    // logged with its message.
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.LogTextForException(), ImportMessages.MovingHistoryVersionFilesToPathSoapException(), soapEx.Detail.Value, file.GetFullName());
+                    // SOAP faults are logged with their detail text when there is one. Any other
+                    // exception is logged with its message.
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.LogTextForException(), ImportMessages.MovingHistoryVersionFilesToPathSoapException(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message, file.GetFullName());
                 }
                 catch (Exception exc)
                 {
@@ -215,7 +215,7 @@ namespace App.Importing
                 }
                 catch (System.Web.Services.Protocols.SoapException soapEx)
                 {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.LogTextForException(), ImportMessages.MovingFilesToPathSoapException(), soapEx.Detail.Value, fileItem.GetFullName());
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ImportMessages.LogTextForException(), ImportMessages.MovingFilesToPathSoapException(), soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message, fileItem.GetFullName());
                 }
                 catch (Exception exc)
                 {
