@@ -1,7 +1,10 @@
 using System;
 using System.IO;
+using System.Reflection;
+using System.Runtime.Serialization;
 using DocumentFormat.OpenXml.Packaging;
 using DocumentFormat.OpenXml.Wordprocessing;
+using Microsoft.SharePoint.Client;
 using Pelvera.DocKIT.Controls;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.Dockit.Importing.ProcessManagement;
@@ -57,6 +60,43 @@ namespace Importer.Tests
 
             Assert.Equal("Invoice", _site.FieldOf(ImporterSite.LibraryUrl + "/report.docx", "DocType"));
             Assert.Equal("Annual report", _site.FieldOf(ImporterSite.LibraryUrl + "/report.docx", "DocTitle"));
+        }
+
+        /// <summary>
+        /// A folder whose modified-by user the task gives no value for takes the modified-by alternate user that the
+        /// task names, while the created-by alternate is SharePoint's default (TaskRunner.4, folder modified-by).
+        /// </summary>
+        [Fact]
+        public void FolderModifiedByTakesItsOwnAlternateUser()
+        {
+            const BindingFlags flags = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;
+            TaskRunner runner = _site.Runner("Folders", TaskTypeValue.ContentImport);
+            MappingSettings mapping = new MappingSettings();
+            mapping.MetadataSettings.ImportFolderModifiedBy = true;
+            mapping.MetadataSettings.FolderModifiedByOptions = SystemUserUpdateOptions.None;
+            mapping.MetadataSettings.AlternateFolderCreatedByType = AlternatevlaueType.SharePointDefault;
+            mapping.MetadataSettings.AlternateFolderModifiedByType = AlternatevlaueType.Specified;
+            mapping.MetadataSettings.AlternateFolderModifiedBy = "TEST\\admin";
+            typeof(TaskRunner).GetField("_mappingSettings", flags).SetValue(runner, mapping);
+            // System users are written through the metadata service; here it has answered that it can write them.
+            FieldInfo updaterField = typeof(TaskRunner).GetField("_x64updater", flags);
+            object updater = FormatterServices.GetUninitializedObject(updaterField.FieldType);
+            updaterField.FieldType.GetField("_verified", flags).SetValue(updater, true);
+            updaterField.SetValue(runner, updater);
+            var list = (Pelvera.SharePoint.Lists.List)typeof(TaskRunner).GetField("_list", flags).GetValue(runner);
+            string adminId;
+            using (var context = new ClientContext(_site.SiteUrl))
+            {
+                User admin = context.Web.EnsureUser("TEST\\admin");
+                context.Load(admin);
+                context.ExecuteQuery();
+                adminId = admin.Id.ToString();
+            }
+
+            var modifiedBy = (FieldValues)typeof(TaskRunner).GetMethod("AssignFolderModifiedBy", flags)
+                .Invoke(runner, new object[] { null, new Pelvera.SharePoint.Lists.RemoteFolder(list, ImporterSite.LibraryUrl), _site.Source });
+
+            Assert.Equal(adminId, modifiedBy.FieldValue);
         }
     }
 }
