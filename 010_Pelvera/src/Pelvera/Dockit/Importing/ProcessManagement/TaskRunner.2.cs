@@ -625,7 +625,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// <summary>
         /// Creates the missing tail of a pipe-separated term path in the field's term set, through
         /// the field's own term store access. This requires CanCreateUnavailableTerms. It returns
-        /// the created term, or null when nothing was created.
+        /// the created term, the deepest existing term when every level already exists, or null
+        /// when nothing was found or created.
         /// </summary>
         internal static Field.TermStore.Term CreateUnavailableTermUsingRom(Field field, string taxonomyFieldValue)
         {
@@ -701,6 +702,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                 // level is missing, they keep the empty Guid and an empty name.
                                 cguidstr = tstTerm.Id;
                                 cidstr = tstTerm.Name;
+                                result = tstTerm;
                             }
                         }
                         catch (Exception ex)
@@ -714,8 +716,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     try
                     {
                         // Nothing is created when a lookup failed, or when every level already
-                        // exists and unavailableTerms is still empty. In that case result stays
-                        // null.
+                        // exists and unavailableTerms is still empty. In the latter case the
+                        // deepest existing term is the result.
                         if (contains && !string.IsNullOrEmpty(unavailableTerms))
                         {
                             result = field.CreateTerms(cguidstr, cidstr, unavailableTerms);
