@@ -1291,7 +1291,7 @@ namespace BdcFields
         /// existing level, and asks the service to create the remainder under that level's GUID. It
         /// throws InvalidTermPathException for any part containing " ; &lt; &gt; |, and
         /// ApplicationException for any other failure. When the whole path already exists, nothing
-        /// is created and null is returned.
+        /// is created and the deepest existing term is returned.
         /// </summary>
         internal static Pelvera.Dockit.Importing.DocKITListManagement14.TermDetails ResolveTermDetails(BdcField field, string termPath)
         {
@@ -1359,6 +1359,7 @@ namespace BdcFields
                             break;
                         }
                         parentId = existing.TermGUID;
+                        result = existing;
                     }
                     catch (Exception ex)
                     {
@@ -1454,6 +1455,7 @@ namespace BdcFields
                             break;
                         }
                         parentId = existing.__na5a7f92bde307a501b3db89f;
+                        result = existing;
                     }
                     catch (Exception ex)
                     {
