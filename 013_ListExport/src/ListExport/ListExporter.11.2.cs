@@ -286,7 +286,7 @@ namespace ListExport
             {
                 // For SOAP faults, the fault detail is kept rather than the message, to be
                 // reported later.
-                _previousURL = soapExp.Detail.Value;
+                _previousURL = soapExp.Detail.InnerText;
                 Diagnostics.LogProvider.GetLogger().WriteToLog(StringTable.ReadText208(), StringTable.ReadText209(), dataURL, _previousURL, soapExp.Message);
 
             }
