@@ -231,16 +231,14 @@ namespace ListExport
                 #endregion
 
 
-                // oLists only gates whether the loop runs. The loop itself walks the unfiltered
-                // Fi3xsZ() collection, so with a list rule set, any non-empty filtered result
-                // still exports every entry.
+                // With a list rule set, only the entries that oLists holds are exported.
                 if (oLists.Count > 0)
                 {
                     // hh keeps the root folder used by ExportRemoteObject when it builds item
                     // paths.
                     hh = strrootfolder;
 
-                    foreach (__n9571a7e38acef1757c493517.ExportContext olistinformation in (CollectionBase)oWebinformation.Fi3xsZ())
+                    foreach (__n9571a7e38acef1757c493517.ExportContext olistinformation in (CollectionBase)oLists)
                     {
                         try
                         {
