@@ -998,11 +998,10 @@ namespace ListExport
 
             LoadFolderInfo(item);
 
-            // The flag tested is skipFolderRules while the one cleared is skipItemRules, so a
-            // document set folder still skips its own folder rules.
+            // Document set folders always have folder rules applied, even when skipping was asked for.
             if (isDocumentSetItem && skipFolderRules)
             {
-                skipItemRules = false;
+                skipFolderRules = false;
             }
 
             try
