@@ -517,6 +517,9 @@ namespace ListExport
                         int indexOfIFirst = _rules.InternalRule.IndexOf(StringTable.о());
                         int indexOfILast = _rules.InternalRule.IndexOf(StringTable.ReadStringAt114Len2());
                         string strInternalName = _rules.InternalRule.Substring(indexOfIFirst + 1, indexOfILast - (indexOfIFirst + 1)).Trim();
+                        // The text before the first marker, such as the joining word of a later rule,
+                        // is kept in front of the rewritten rule.
+                        string strPrefix = indexOfIFirst > 0 ? _rules.InternalRule.Substring(0, indexOfIFirst) : string.Empty;
                         if (_rules.InternalRule.Contains(StringTable.ReadStringAt118Len14()))
                         {
                             // The range keyword lies after the last marker in the display text and
@@ -531,7 +534,7 @@ namespace ListExport
                                 // A two-sided rule repeats the field name for the begin bound and
                                 // the end bound. The dates come from ToShortDateString, so their
                                 // format follows the current culture.
-                                string strInternalRule = StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
+                                string strInternalRule = strPrefix + StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
                                 _rules.InternalRule = strInternalRule;
                             }
                             else if (string.Equals(strDateRange, StringTable.ReadStringAt40652Len20(), StringComparison.InvariantCultureIgnoreCase))
@@ -539,7 +542,7 @@ namespace ListExport
                                 DateTime dtBegin, dtEnd;
                                 // To Get DateRange
                                 GetDateRange(DateRangeEnum.WithinThisMonth, out dtBegin, out dtEnd);
-                                string strInternalRule = StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
+                                string strInternalRule = strPrefix + StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
                                 _rules.InternalRule = strInternalRule;
                             }
                             else if (string.Equals(strDateRange, StringTable.ReadStringAt40184Len18(), StringComparison.InvariantCultureIgnoreCase))
@@ -547,7 +550,7 @@ namespace ListExport
                                 DateTime dtBegin, dtEnd;
                                 // To Get DateRange
                                 GetDateRange(DateRangeEnum.WithinLastWeek, out dtBegin, out dtEnd);
-                                string strInternalRule = StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
+                                string strInternalRule = strPrefix + StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
                                 _rules.InternalRule = strInternalRule;
                             }
                             else if (string.Equals(strDateRange, StringTable.ReadStringAt39854Len20(), StringComparison.InvariantCultureIgnoreCase))
@@ -555,7 +558,7 @@ namespace ListExport
                                 DateTime dtBegin, dtEnd;
                                 // To Get DateRange
                                 GetDateRange(DateRangeEnum.WithinLastMonth, out dtBegin, out dtEnd);
-                                string strInternalRule = StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
+                                string strInternalRule = strPrefix + StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
                                 _rules.InternalRule = strInternalRule;
                             }
                             else if (string.Equals(strDateRange, StringTable.ReadStringAt39416Len10(), StringComparison.InvariantCultureIgnoreCase))
@@ -565,7 +568,7 @@ namespace ListExport
                                 GetDateRange(DateRangeEnum.ChangedOnToday, out dtBegin, out dtEnd);
                                 // Single-day ranges use only the end date, with a different
                                 // operator text, and the begin date is ignored.
-                                string strInternalRule = StringTable.о() + strInternalName + StringTable.ReadText2152() + dtEnd.ToShortDateString() + StringTable.ю();
+                                string strInternalRule = strPrefix + StringTable.о() + strInternalName + StringTable.ReadText2152() + dtEnd.ToShortDateString() + StringTable.ю();
                                 _rules.InternalRule = strInternalRule;
                             }
                             else if (string.Equals(strDateRange, StringTable.ReadStringAt38738Len18(), StringComparison.InvariantCultureIgnoreCase))
@@ -573,7 +576,7 @@ namespace ListExport
                                 DateTime dtBegin, dtEnd;
                                 // To Get DateRange
                                 GetDateRange(DateRangeEnum.ChangedOnYesterday, out dtBegin, out dtEnd);
-                                string strInternalRule = StringTable.о() + strInternalName + StringTable.ReadText2152() + dtEnd.ToShortDateString() + StringTable.ю();
+                                string strInternalRule = strPrefix + StringTable.о() + strInternalName + StringTable.ReadText2152() + dtEnd.ToShortDateString() + StringTable.ю();
                                 _rules.InternalRule = strInternalRule;
                             }
                             else if (string.Equals(strDateRange, StringTable.ReadStringAt38254Len22(), StringComparison.InvariantCultureIgnoreCase))
@@ -581,7 +584,7 @@ namespace ListExport
                                 DateTime dtBegin, dtEnd;
                                 // To Get DateRange
                                 GetDateRange(DateRangeEnum.LastOneWeek, out dtBegin, out dtEnd);
-                                string strInternalRule = StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
+                                string strInternalRule = strPrefix + StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
                                 _rules.InternalRule = strInternalRule;
                             }
                             else if (string.Equals(strDateRange, StringTable.ReadStringAt29776Len24(), StringComparison.InvariantCultureIgnoreCase))
@@ -589,7 +592,7 @@ namespace ListExport
                                 DateTime dtBegin, dtEnd;
                                 // To Get DateRange
                                 GetDateRange(DateRangeEnum.LastTwoWeek, out dtBegin, out dtEnd);
-                                string strInternalRule = StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
+                                string strInternalRule = strPrefix + StringTable.о() + strInternalName + StringTable.ReadText2122() + dtBegin.ToShortDateString() + StringTable.ReadText2132() + strInternalName + StringTable.ReadText2142() + dtEnd.ToShortDateString() + StringTable.ю();
                                 _rules.InternalRule = strInternalRule;
                             }
                         }
@@ -609,7 +612,7 @@ namespace ListExport
         }
 
         /// <summary>
-        /// This follows the same conversion as the list rules but keeps the text before the first
+        /// This follows the same conversion as the list rules and keeps the text before the first
         /// marker, so the folder prefix survives the rewrite.
         /// </summary>
         private void BuildFolderRuleText(List<ExportRules> exportRules)
