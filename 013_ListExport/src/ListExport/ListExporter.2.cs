@@ -370,6 +370,7 @@ namespace ListExport
 							int num2 = current.InternalRule.IndexOf(a.ExportStrings.ago());
 							int length = current.InternalRule.Length;
 							string text = current.InternalRule.Substring(num + 1, num2 - (num + 1)).Trim();
+							string prefix = num > 0 ? current.InternalRule.Substring(0, num) : string.Empty;
 							if (current.InternalRule.Contains(a.ExportStrings.akm()))
 							{
 								// The keyword is taken from DisplayRule, not InternalRule. It is
@@ -389,6 +390,7 @@ namespace ListExport
 									this.ComputeDateRange(DateRangeEnum.WithinThisWeek, out dateTime, out dateTime2);
 									string internalRule = string.Concat(new string[]
 									{
+										prefix,
 										a.ExportStrings.agn(),
 										text,
 										a.ExportStrings.bsz(),
@@ -406,6 +408,7 @@ namespace ListExport
 									this.ComputeDateRange(DateRangeEnum.WithinThisMonth, out dateTime, out dateTime2);
 									string internalRule = string.Concat(new string[]
 									{
+										prefix,
 										a.ExportStrings.agn(),
 										text,
 										a.ExportStrings.bsz(),
@@ -423,6 +426,7 @@ namespace ListExport
 									this.ComputeDateRange(DateRangeEnum.WithinLastWeek, out dateTime, out dateTime2);
 									string internalRule = string.Concat(new string[]
 									{
+										prefix,
 										a.ExportStrings.agn(),
 										text,
 										a.ExportStrings.bsz(),
@@ -440,6 +444,7 @@ namespace ListExport
 									this.ComputeDateRange(DateRangeEnum.WithinLastMonth, out dateTime, out dateTime2);
 									string internalRule = string.Concat(new string[]
 									{
+										prefix,
 										a.ExportStrings.agn(),
 										text,
 										a.ExportStrings.bsz(),
@@ -459,6 +464,7 @@ namespace ListExport
 									this.ComputeDateRange(DateRangeEnum.ChangedOnToday, out dateTime, out dateTime2);
 									string internalRule = string.Concat(new string[]
 									{
+										prefix,
 										a.ExportStrings.agn(),
 										text,
 										a.ExportStrings.btc(),
@@ -472,6 +478,7 @@ namespace ListExport
 									this.ComputeDateRange(DateRangeEnum.ChangedOnYesterday, out dateTime, out dateTime2);
 									string internalRule = string.Concat(new string[]
 									{
+										prefix,
 										a.ExportStrings.agn(),
 										text,
 										a.ExportStrings.btc(),
@@ -485,6 +492,7 @@ namespace ListExport
 									this.ComputeDateRange(DateRangeEnum.LastOneWeek, out dateTime, out dateTime2);
 									string internalRule = string.Concat(new string[]
 									{
+										prefix,
 										a.ExportStrings.agn(),
 										text,
 										a.ExportStrings.bsz(),
@@ -502,6 +510,7 @@ namespace ListExport
 									this.ComputeDateRange(DateRangeEnum.LastTwoWeek, out dateTime, out dateTime2);
 									string internalRule = string.Concat(new string[]
 									{
+										prefix,
 										a.ExportStrings.agn(),
 										text,
 										a.ExportStrings.bsz(),
