@@ -412,6 +412,7 @@ namespace ListExport
                             // match the current one; if more mismatches occur than there are
                             // segments, the index goes out of range and the outer catch logs it.
                             string[] ruleQuery = exportQuery.Split(CamlRuleBuilder.GetMatchedTokens(), StringSplitOptions.RemoveEmptyEntries); int i = 0;
+                            rulesCollectionObject = new List<CompositeRule>();
                             foreach (ExportRules item in ruleCollection)
                             {
                                 #region Internal Rule Contains
@@ -428,7 +429,6 @@ namespace ListExport
                                     // At a segment boundary the rules collected so far are closed
                                     // into one group, and the current rule then starts a new
                                     // group.
-                                    rulesCollectionObject = new List<CompositeRule>();
                                     if (compositeRule != null)
                                     {
                                         rulesCollectionObject.Add(compositeRule);
@@ -447,16 +447,23 @@ namespace ListExport
                             {
                                 rulesCollectionObject.Add(compositeRule);
                             }
-                            // Only the first two groups are combined; the join depends on
+                            else if (rulesCollectionObject.Count > 1 && ruleExpression != null)
+                            {
+                                rulesCollectionObject.Add((CompositeRule)ruleExpression);
+                            }
+                            // All groups are combined in order; the join depends on
                             // TrimmedMatch.
                             if (rulesCollectionObject.Count > 1)
                             {
-                                compositeRule = null;
+                                compositeRule = rulesCollectionObject[0];
 
-                                if (string.Equals(CamlRuleBuilder.TrimmedMatch, StringTable.в()))
-                                    compositeRule = CompositeRule.bm(rulesCollectionObject[0], rulesCollectionObject[1]);
-                                else
-                                    compositeRule = CompositeRule.bl(rulesCollectionObject[0], rulesCollectionObject[1]);
+                                for (int k = 1; k < rulesCollectionObject.Count; k++)
+                                {
+                                    if (string.Equals(CamlRuleBuilder.TrimmedMatch, StringTable.в()))
+                                        compositeRule = CompositeRule.bm(compositeRule, rulesCollectionObject[k]);
+                                    else
+                                        compositeRule = CompositeRule.bl(compositeRule, rulesCollectionObject[k]);
+                                }
 
                                 filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.C0xxtZ() + StringTable.ReadStringAt2600Len16();
                             }
@@ -645,16 +652,18 @@ namespace ListExport
 
             if (this.isItemExportApplicable.Contains(StringTable.ReadText296()))
             {
-                double lastExportVersion, sharePointVersion;
-                double.TryParse(this.lastExportVersionNumber, out lastExportVersion);
+                System.Version lastExportVersion;
+                // A stored version that cannot be parsed counts as 0.0.
+                if (!System.Version.TryParse(this.lastExportVersionNumber, out lastExportVersion))
+                {
+                    lastExportVersion = new System.Version(0, 0);
+                }
                 int result = DateTime.Compare(itemModifiedDate, this.lastExportTime);
                 // An item not modified since the last export is skipped when the stored version is
-                // at or above its version. Versions are compared as doubles, so "1.10" parses as
-                // 1.1 and compares below "1.9".
+                // at or above its version.
                 if (result < 0 || result == 0)
                 {
-                    double.TryParse(itemVersion.ToString(), out sharePointVersion);
-                    if (lastExportVersion >= sharePointVersion)
+                    if (lastExportVersion >= itemVersion)
                     {
                         return false;
                     }
