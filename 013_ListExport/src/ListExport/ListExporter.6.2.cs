@@ -1007,9 +1007,17 @@ namespace ListExport
                     {
                         string localeCurrencyCode = column.GetColumnNode().Attributes[StringTable.ReadText0392()].Value;
                         // The attribute holds a locale id; its culture supplies the currency
-                        // symbol placed before the value.
-                        CultureInfo ci = new CultureInfo(Convert.ToInt32(localeCurrencyCode));
-                        currencySymbol = ci.NumberFormat.CurrencySymbol;
+                        // symbol placed before the value. An unknown or non-numeric id leaves the
+                        // symbol empty, and the value is still written.
+                        try
+                        {
+                            CultureInfo ci = new CultureInfo(Convert.ToInt32(localeCurrencyCode));
+                            currencySymbol = ci.NumberFormat.CurrencySymbol;
+                        }
+                        catch (Exception)
+                        {
+                            currencySymbol = string.Empty;
+                        }
                     }
                     metadataWriter.WriteValue(currencySymbol + StringTable.ReadCurrencySeparator() + columnInfo.DefaultValue.ToString());
                 }
