@@ -168,17 +168,16 @@ namespace ListExport
                                     // metadata matches the local file.
                                     if (document != null && ExportEnvironment.GetSourceKind() != 1 && ExportEnvironment.GetConnection().GetServerInfo().GetVersionFamily() > SPVersionFamily.Foundation2010)
                                     {
-                                        // This size is in bytes, unlike the kilobyte count set
-                                        // from the item properties earlier, so the totals added
-                                        // for status 1 or 3 mix units for these documents.
-                                        currentFileSize = writer.BaseStream.Length;
+                                        // The size is kept in the same unit as the count set from
+                                        // the item properties earlier; the properties keep bytes.
+                                        currentFileSize = ToKilobyteCount(writer.BaseStream.Length);
                                         if (document.GetItemProperties().ContainsKey((object)StringTable.ReadStringAt1942Len24()))
                                         {
-                                            document.GetItemProperties()[(object)StringTable.ReadStringAt1942Len24()] = (object)currentFileSize;
+                                            document.GetItemProperties()[(object)StringTable.ReadStringAt1942Len24()] = (object)writer.BaseStream.Length;
                                         }
                                         else
                                         {
-                                            document.GetItemProperties().Add((object)StringTable.ReadStringAt1942Len24(), (object)currentFileSize);
+                                            document.GetItemProperties().Add((object)StringTable.ReadStringAt1942Len24(), (object)writer.BaseStream.Length);
                                         }
                                     }
                                     exportFailed = false;
