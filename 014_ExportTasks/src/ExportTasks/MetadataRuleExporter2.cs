@@ -444,10 +444,7 @@ namespace ExportTasks
 									// Unknown status text maps to an empty string, which is then
 									// written as the value.
 									string status = MapStatusValue(subRules.Value);
-									// This branch uses the bare Relation rather than text, so an
-									// opening group marker taken from the rule is not carried into
-									// status conditions.
-									condition = subRules.Relation + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(status);
+									condition = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(status);
 								}
 								else if (subRules.DisplayName.ToLower() == StringTable.DecodeAt2452Len14() && subRules.Type == StringTable.DecodeAt1368Len8())
 								{
