@@ -451,8 +451,7 @@ namespace ListExport
             {
                 _xmlTextWriter.WriteStartElement(ExportStrings.bbf());
 
-                // Members are written in descending name order. This order also decides which
-                // members are cut off when the duplicate check returns early.
+                // Members are written in descending name order.
                 foreach (var member in _ADGroupMembers.OrderBy(o => o.Name).Reverse())
                 {
                     try
@@ -464,16 +463,14 @@ namespace ListExport
                         {
                             var _group = (GroupPrincipal)member;
 
-                            // If the group was already written, stop here.
+                            // If the group was already written, skip it.
                             if (LogBuffer.ToString().Contains(_group.Sid.ToString()))
                             {
                                 ExportLogger.GetLogger().WriteToLog(ExportStrings.bba(), ExportStrings.bbh(), member.Name);
-                                // Returning here ends the whole member loop, not just this member.
-                                // Members later in the descending order are not written, and the
-                                // closing tag still comes from the finally block below. LogBuffer
-                                // holds the SIDs of groups already expanded, which keeps a group
-                                // that contains itself from recursing forever.
-                                return;
+                                // Only this member is skipped; the remaining members are still
+                                // written. LogBuffer holds the SIDs of groups already expanded,
+                                // which keeps a group that contains itself from recursing forever.
+                                continue;
                             }
 
                             // The SID is recorded before recursing, so a cycle back to this group
