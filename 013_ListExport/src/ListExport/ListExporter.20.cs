@@ -196,6 +196,7 @@ namespace ListExport
             {
                 foreach (Rules rItem1 in searchRules.Rules)
                 {
+                    isParent = false;
                     if (rItem1.subRules != null)
                     {
                         foreach (SubRuleItem property in ruleItems)
@@ -269,13 +270,14 @@ namespace ListExport
         {
             scopeMessage = "";
             System.Text.StringBuilder internalRuleCondition = new System.Text.StringBuilder();
-            // True here means "no matching property found yet". It is set to false once a property
-            // with the same name is seen.
+            // True here means "no matching property found yet". It is set again for each rule, and
+            // to false once a property with the same name is seen.
             bool isParent = true;
             try
             {
                 foreach (Rules rItem1 in searchRules.Rules)
                 {
+                    isParent = true;
                     if (rItem1.subRules != null)
                     {
                         foreach (SubRuleItem property in ruleItems)
@@ -597,8 +599,9 @@ namespace ListExport
                         Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.SearchServiceLogSource(), ExportStrings.PrimarySearchLogTitle(), totalResults.ToString());
                     }
                     // Adds one page for a partial remainder, based on totalResults. For example,
-                    // 250 rows gives 3 pages and 200 gives 2. A total of zero never adds a page.
-                    if (Convert.ToInt32(totalResults) % 100 != 0 && totalResults > 0)
+                    // with a row limit of 100, 250 rows gives 3 pages and 200 gives 2. A total of
+                    // zero never adds a page.
+                    if (Convert.ToInt32(totalResults) % Convert.ToInt32(ExportSettings.SearchRuleSettings.rowLimit) != 0 && totalResults > 0)
                     {
                         pageCount++;
                     }
@@ -753,9 +756,9 @@ namespace ListExport
                 responseText = _iPSearchService.GetQueryText();
 
                 pageCount = Convert.ToInt32(_iPSearchService.GetTotalRows()) / Convert.ToInt32(ExportSettings.SearchRuleSettings.rowLimit);
-                // Same remainder rule as the primary search. For example, 150 rows gives 1 from
-                // the division, then 2 after this step.
-                if (Convert.ToInt32(totalResults) % 100 != 0 && totalResults > 0)
+                // Same remainder rule as the primary search. For example, with a row limit of 100,
+                // 150 rows gives 1 from the division, then 2 after this step.
+                if (Convert.ToInt32(totalResults) % Convert.ToInt32(ExportSettings.SearchRuleSettings.rowLimit) != 0 && totalResults > 0)
                 {
                     pageCount++;
                 }
