@@ -341,7 +341,7 @@ namespace TaskRunner.SharePoint
                         counter = Convert.ToInt32(legasySearch.SearchResultsCount()) / Convert.ToInt32(taskXML.SearchRuleSettings.rowLimit);
                         Logger.GetInstance().WriteToLog(Strings.LogSourceSearch(), Strings.LogHandleSearchListItems(), totalResultCount.ToString());
                     }
-                    if (Convert.ToInt32(totalResultCount) % 100 != 0 && totalResultCount > 0)
+                    if (Convert.ToInt32(totalResultCount) % Convert.ToInt32(taskXML.SearchRuleSettings.rowLimit) != 0 && totalResultCount > 0)
                     {
                         counter = counter + 1;
                     }
@@ -450,7 +450,7 @@ namespace TaskRunner.SharePoint
                 totalResultCount = Convert.ToInt32(spSearch.SearchResultsCount());
                 searchMessage = spSearch.GetLastMessage();
                 counter = Convert.ToInt32(spSearch.SearchResultsCount()) / Convert.ToInt32(taskXML.SearchRuleSettings.rowLimit);
-                if (Convert.ToInt32(totalResultCount) % 100 != 0 && totalResultCount > 0)
+                if (Convert.ToInt32(totalResultCount) % Convert.ToInt32(taskXML.SearchRuleSettings.rowLimit) != 0 && totalResultCount > 0)
                 {
                     counter = counter + 1;
                 }
