@@ -213,6 +213,9 @@ namespace ListExport
                                 // existing part is opened in Update mode and appended to rather
                                 // than replaced.
                                 ArchivePath = ArchivePath.Substring(0, ArchivePath.LastIndexOf(ExportStrings.ArchiveExtension())) + ExportStrings.ArchivePartSeparator() + i.ToString() + ExportStrings.ArchivePartExtension();
+                                // The previous part is disposed so its entries are written.
+                                Archive.Dispose();
+                                szFileSize = 0;
                                 if (FileHelper.Exists(ArchivePath))
                                 {
                                     ExportLogger.GetLogger().WriteToLog(ExportStrings.ZipWriterInfoSource(), ExportStrings.ZipExportedFilesMethod(), ExportStrings.ArchiveExistsMessage(), ArchivePath);
@@ -224,15 +227,15 @@ namespace ListExport
                                 }
                             }
                             Archive.CreateEntryFromFile(file, relativePath, CompressionLevel.Optimal);
+                            // An archive opened in Update mode only writes to disk when disposed,
+                            // so the size counted is the total length of the files added to this
+                            // part; the cap check runs on the next file, so one file can push a
+                            // part past the cap before a new part is started.
+                            szFileSize += new FileInfo(file).Length;
                             // Each source file is deleted as soon as it is in the archive; the
                             // whole folder is removed in the finally block even when an exception
                             // stops the loop partway.
                             FileHelper.Delete(file);
-                            FileInfo fi = new FileInfo(ArchivePath);
-                            // The size is read back from the archive file after each entry, so the
-                            // cap check runs on the next file; one file can push a part past the
-                            // cap before a new part is started.
-                            szFileSize = fi.Length;
                         }
                     }
                 }
