@@ -1087,7 +1087,7 @@ namespace ListExport
             {
                 // SOAP faults carry their reason in Detail, so that text is kept rather than the
                 // general message.
-                this.statusDetail = soapExc.Detail.Value;
+                this.statusDetail = soapExc.Detail.InnerText;
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.RemoteObjectClassName(), ExportStrings.FetchRemoteObjectMethodName(), new object[] { url, this.statusDetail, soapExc.Message });
             }
             catch (Exception exc2)
