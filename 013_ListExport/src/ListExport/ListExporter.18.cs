@@ -771,7 +771,7 @@ namespace ListExport
 				}
 				catch (SoapException fileSoapError)
 				{
-					Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.ExportLogSource(), ExportStrings.FileQueueError(), new object[] { fileSoapError.Detail.Value, this.ExportConfig.GetSite().GetSiteUrl(), folderUrl, folderPath});
+					Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.ExportLogSource(), ExportStrings.FileQueueError(), new object[] { fileSoapError.Detail.InnerText, this.ExportConfig.GetSite().GetSiteUrl(), folderUrl, folderPath});
 				}
 				catch (Exception fileError)
 				{
@@ -835,7 +835,7 @@ namespace ListExport
 				}
 				catch (SoapException folderSoapError)
 				{
-					Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.ExportLogSource(), ExportStrings.FolderQueueError(), new object[] { folderSoapError.Detail.Value, this.ExportConfig.GetSite().GetSiteUrl(), folderUrl, folderPath});
+					Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.ExportLogSource(), ExportStrings.FolderQueueError(), new object[] { folderSoapError.Detail.InnerText, this.ExportConfig.GetSite().GetSiteUrl(), folderUrl, folderPath});
 				}
 				catch (Exception folderError)
 				{
