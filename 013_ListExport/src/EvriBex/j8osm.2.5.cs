@@ -644,7 +644,7 @@ namespace EvriBex
             {
                 // For SOAP faults, the detail text from the server is kept instead of the generic
                 // message.
-                xmw2z = ex.Detail.Value;
+                xmw2z = ex.Detail.InnerText;
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.agt(), b.ar.agu(), ListUrl, xmw2z, ex.Message);
             }
             catch (Exception ex)
