@@ -651,7 +651,7 @@ namespace EvriBex
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.Value, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                                 catch (Exception ex)
                                 {
@@ -696,7 +696,7 @@ namespace EvriBex
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.Value, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                             catch (Exception ex)
                             {
