@@ -416,6 +416,7 @@ namespace ListExport
                             // otherwise indexing throws and the outer catch logs it.
                             string[] queryString = query.Split(c.NameNormalizer.buUAz(), StringSplitOptions.RemoveEmptyEntries);
                             int i = 0;
+                            ge = new List<c.w>();
                             foreach (var rule in rules)
                             {
                                 if (queryString[i].Contains(rule.InternalRule.TrimEnd(charArray)))
@@ -426,10 +427,7 @@ namespace ListExport
                                 {
                                     i++;
                                     // When a group ends, the folder condition wins over the plain
-                                    // condition if both are set. ge is rebuilt here, so it holds
-                                    // only the most recently closed group before the new one
-                                    // starts.
-                                    ge = new List<c.w>();
+                                    // condition if both are set. Each closed group is added to ge.
                                     if (folderConditionValue != null)
                                     {
                                         ge.Add(folderConditionValue);
@@ -448,19 +446,26 @@ namespace ListExport
                             {
                                 ge.Add(folderConditionValue);
                             }
+                            else if (ge.Count > 1 && condition != null)
+                            {
+                                ge.Add(condition);
+                            }
 
-                            // Only the first two collected conditions are combined. Whether they
-                            // are joined with tt or ts depends on whether INMlK equals aga.
+                            // All collected conditions are combined in order. Whether they are
+                            // joined with tt or ts depends on whether INMlK equals aga.
                             if (ge.Count > 1)
                             {
-                                folderConditionValue = null;
-                                if (string.Equals(c.NameNormalizer.INMlK, a.ExportStrings.aga()))
+                                folderConditionValue = ge[0];
+                                for (int k = 1; k < ge.Count; k++)
                                 {
-                                    folderConditionValue = c.w.tt(ge[0], ge[1]);
-                                }
-                                else
-                                {
-                                    folderConditionValue = c.w.ts(ge[0], ge[1]);
+                                    if (string.Equals(c.NameNormalizer.INMlK, a.ExportStrings.aga()))
+                                    {
+                                        folderConditionValue = c.w.tt(folderConditionValue, ge[k]);
+                                    }
+                                    else
+                                    {
+                                        folderConditionValue = c.w.ts(folderConditionValue, ge[k]);
+                                    }
                                 }
                                 ListUrl = a.ExportStrings.akk() + folderConditionValue.C0xxtZ() + a.ExportStrings.akl();
                             }
@@ -663,8 +668,8 @@ namespace ListExport
 
         /// <summary>
         /// Decides whether a file version is exported. When the ayh or ayi filter is active,
-        /// versions dated on or before EndTime are excluded if ListTitle, parsed as a number, is at
-        /// least the version's number. include is never cleared in the shown code, so only the
+        /// versions dated on or before EndTime are excluded if ListTitle, parsed as a version, is
+        /// at least the version's number. include is never cleared in the shown code, so only the
         /// version type decides after that check.
         /// </summary>
         internal bool IsVersionIncluded(int index, Version version, DateTime versionDate)
@@ -672,16 +677,16 @@ namespace ListExport
             bool include = true;
             if (ItemFilter.Contains(a.ExportStrings.ayh()) || ItemFilter.Contains(a.ExportStrings.ayi()))
             {
-                double currentBatch, executionBatch;
-                // TryParse uses the current culture, and a failed parse leaves 0. A ListTitle that
-                // does not parse therefore excludes every version whose number also fails to parse
-                // or is 0.
-                double.TryParse(ListTitle, out currentBatch);
+                Version currentBatch;
+                // A ListTitle that does not parse as a version counts as 0.0.
+                if (!Version.TryParse(ListTitle, out currentBatch))
+                {
+                    currentBatch = new Version(0, 0);
+                }
                 var comparisonValue = DateTime.Compare(versionDate, EndTime);
                 if (comparisonValue < 0 || comparisonValue == 0)
                 {
-                    double.TryParse(version.ToString(), out executionBatch);
-                    if (currentBatch >= executionBatch)
+                    if (currentBatch >= version)
                     {
                         return false;
                     }
