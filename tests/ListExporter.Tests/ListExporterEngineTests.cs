@@ -133,6 +133,27 @@ namespace ListExporter.Tests
             }
         }
 
+        [Fact]
+        public void ListDateRangeRule_KeepsTheWordThatJoinsItToTheRuleBefore()
+        {
+            // A list condition of two rules; the second, on a relative date range, starts with the word that joins it
+            // to the first, and is rewritten to the range's dates when the run loads its rules.
+            string modified = ListExport.StringTable.о() + "Modified" + ListExport.StringTable.ReadStringAt114Len2();
+            string title = ListExport.StringTable.о() + "Title" + ListExport.StringTable.ReadStringAt114Len2() + " = 'Report'";
+            var dated = new ExportRules("Modified" + ListExport.StringTable.о() + ListExport.StringTable.ReadStringAt42700Len18() + ".",
+                " And " + modified + ListExport.StringTable.ReadStringAt118Len14());
+            var settings = new TaskSettings();
+            settings.ListRuleSettings.ApplyExportCondition = true;
+            settings.MetadataRules.Add(new ExportRules(title, title));
+            settings.MetadataRules.Add(dated);
+            ListExport.ListExporter exporter = CreateExporter(settings, OpenLibrary());
+
+            typeof(ListExport.ListExporter).GetMethod("LoadRuleTables", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(exporter, null);
+
+            Assert.DoesNotContain(ListExport.StringTable.ReadStringAt118Len14(), dated.InternalRule);
+            Assert.StartsWith(" And " + ListExport.StringTable.о() + "Modified", dated.InternalRule);
+        }
+
         /// <summary>ExportItem over the library's document with a CSV metadata file; the file's lines.</summary>
         private string[] ExportDocumentToCsv(string siteUrl)
         {
