@@ -36,6 +36,7 @@ namespace DocumentImport
                     }
                     else
                     {
+                        CloseDocumentProperties(properties, string.Format(Resources.ResourceStrings.CloseContextFormat(), context, filePath));
                         PropertiesOpened = TryOpenOleDocument(filePath, context, ref properties);
                     }
                 }
@@ -914,6 +915,7 @@ namespace DocumentImport
             {
                 if (!(TryOpenOleFile(filePath, context, ref properties)))
                 {
+                    CloseDocumentProperties(properties, string.Format(Resources.ResourceStrings.CloseContextFormat(), context, filePath));
                     PropertiesOpened = TryOpenOleDocument(filePath, context, ref properties);
                 }
                 else
