@@ -59,6 +59,7 @@ namespace DocumentImport
                     // last open attempt for the whole class, not only for this call.
                     if (!TryOpenOleFile(PathName, methodName, ref objOLEDoc))
                     {
+                        CloseDocumentProperties(objOLEDoc, string.Format(ResourceStrings.ReleasedOleDocDetails(), methodName, PathName));
                         OleDocumentOpened = TryOpenOleDocument(PathName, methodName, ref objOLEDoc);
                     }
                     else
@@ -279,6 +280,7 @@ namespace DocumentImport
 
                     if (!TryOpenOleFile(PathName, methodName, ref objOLEDoc))
                     {
+                        CloseDocumentProperties(objOLEDoc, string.Format(ResourceStrings.ReleasedOleDocDetails(), methodName, PathName));
                         OleDocumentOpened = TryOpenOleDocument(PathName, methodName, ref objOLEDoc);
                     }
                     else
