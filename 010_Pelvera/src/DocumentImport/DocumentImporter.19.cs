@@ -660,6 +660,7 @@ namespace DocumentImport
                     // Either call may leave zvdoc null.
                     if ((!TryOpenOleFile(strFilePath, stringName, ref zvdoc)))
                     {
+                        CloseDocumentProperties(zvdoc, string.Format(ResourceStrings.PropertiesCloseMessage(), stringName, strFilePath));
                         TryOpenOleDocument(strFilePath, stringName, ref zvdoc);
                     }
                     try
@@ -718,6 +719,7 @@ namespace DocumentImport
                     {
                         if ((!TryOpenOleFile(strFilePath, stringName, ref zvdoc)))
                         {
+                            CloseDocumentProperties(zvdoc, string.Format(ResourceStrings.PropertiesCloseMessage(), stringName, strFilePath));
                             TryOpenOleDocument(strFilePath, stringName, ref zvdoc);
                         }
                         try
