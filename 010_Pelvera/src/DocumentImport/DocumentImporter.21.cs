@@ -567,6 +567,7 @@ namespace DocumentImport
 						}
 						else
 						{
+							CloseDocumentProperties(properties, Res.LoadInfoImporterFormat());
 							isDocumentOpen = TryOpenOleDocument(documentPath, format, ref properties);
 						}
 						fieldName = fieldName.Replace(Res.ExcludeFieldPrefix(), "");
