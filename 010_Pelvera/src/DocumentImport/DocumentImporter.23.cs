@@ -181,7 +181,7 @@ namespace DocumentImport
                 {
                     // For SOAP faults the server's detail text is logged instead of the exception
                     // message, together with the item URL.
-                    LogManager.GetLogWriter().WriteToLog(ResourceStrings.ImporterModuleName(), ResourceStrings.QueueFolderCollectionSource(), ex.Detail.Value, item.DisplayUrl);
+                    LogManager.GetLogWriter().WriteToLog(ResourceStrings.ImporterModuleName(), ResourceStrings.QueueFolderCollectionSource(), ex.Detail != null ? ex.Detail.InnerText : ex.Message, item.DisplayUrl);
                 }
                 catch (Exception ex)
                 {
@@ -221,7 +221,7 @@ namespace DocumentImport
                 }
                 catch (SoapException ex)
                 {
-                    LogManager.GetLogWriter().WriteToLog(ResourceStrings.ImporterModuleName(), ResourceStrings.QueueFileCollectionSource(), ex.Detail.Value, item.DisplayUrl);
+                    LogManager.GetLogWriter().WriteToLog(ResourceStrings.ImporterModuleName(), ResourceStrings.QueueFileCollectionSource(), ex.Detail != null ? ex.Detail.InnerText : ex.Message, item.DisplayUrl);
                 }
                 catch (Exception ex)
                 {
