@@ -702,7 +702,7 @@ namespace DocumentImport
             {
                 // For SOAP faults, the server detail text is used as the message, not the
                 // exception message.
-                strErrorMessage = sopExeption.Detail.Value;
+                strErrorMessage = sopExeption.Detail != null ? sopExeption.Detail.InnerText : sopExeption.Message;
 
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.LibraryModuleName(), ResourceStrings.NoAccessVerfiyError(), DestinationFile, strErrorMessage, sopExeption.Message);
 
