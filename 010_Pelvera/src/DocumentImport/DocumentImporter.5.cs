@@ -349,8 +349,8 @@ namespace DocumentImport
                                     importSettings.MetadataSettings.AlternateFolderCreatedDate + ResourceStrings.DateErrorSuffix();
                             }
                             // The alternate counts as applied only when its parse succeeded. The
-                            // error text then holds only the "alternate applied" notice.
-                            if (string.IsNullOrEmpty(createdError))
+                            // "alternate applied" notice is then added to the error text.
+                            if (createdDate != System.DateTime.MinValue)
                             {
                                 createdError += ResourceStrings.AlternateAppliedPrefix() + importSettings.MetadataSettings.AlternateFolderCreatedDate +
                                     ResourceStrings.AlternateAppliedSuffix();
@@ -554,7 +554,7 @@ namespace DocumentImport
                                 modifiedError = ResourceStrings.DateErrorPrefix() + ex.Message + ResourceStrings.DateErrorSourceLabel() +
                                     importSettings.MetadataSettings.AlternateFolderModifiedDate + ResourceStrings.DateErrorSuffix();
                             }
-                            if (string.IsNullOrEmpty(modifiedError))
+                            if (modifiedDate != System.DateTime.MinValue)
                             {
                                 modifiedError += ResourceStrings.AlternateAppliedPrefix() + importSettings.MetadataSettings.AlternateFolderModifiedDate +
                                     ResourceStrings.AlternateAppliedSuffix();
