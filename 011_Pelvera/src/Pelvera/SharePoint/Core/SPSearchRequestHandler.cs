@@ -145,9 +145,9 @@ namespace Pelvera.SharePoint.Core {
                                     continue;
                                 }
                                 if (!await action(new SearchItem() { Path = path, ItemName = title, ItemType = contentClass, LastModifiedDate = GetDateTime(modifiedTime) })) {
-                                    // A false result from the callback leaves only the element
-                                    // loop. The enclosing table and query loops still run.
-                                    break;
+                                    // A false result from the callback stops reading any
+                                    // further results.
+                                    return;
                                 }
                                 // The fields are cleared after each emitted item so that the next
                                 // item needs all four keys again. Without this, every later key
@@ -327,6 +327,11 @@ namespace Pelvera.SharePoint.Core {
                             for (int xmlNodeCount = 0; xmlNodeCount <= nodeList.Count - 1; xmlNodeCount++) {
                                 try {
                                     try {
+                                        title = string.Empty;
+                                        path = string.Empty;
+                                        contentClass = string.Empty;
+                                        createdDate = DateTime.MinValue;
+                                        modifiedDate = DateTime.MinValue;
                                         XmlNode nNodeList = nodeList.Item(xmlNodeCount);
                                         if (nNodeList != null) {
                                             foreach (XmlNode node in nNodeList) {
@@ -339,10 +344,9 @@ namespace Pelvera.SharePoint.Core {
                                                 propName.Add(node.ChildNodes[0].InnerText.ToUpper(), node.ChildNodes[2].InnerText);
                                             }
                                         }
-                                        // A property that is missing or empty keeps the value
-                                        // taken from an earlier result, because title, path,
-                                        // contentClass and the dates are not reset between
-                                        // results.
+                                        // title, path, contentClass and the dates are reset at
+                                        // the start of each result, so a property that is missing
+                                        // or empty keeps its default.
                                         if (propName.ContainsKey("TITLE") && !string.IsNullOrEmpty(propName["TITLE"])) {
                                             title = propName["TITLE"];
                                         }
@@ -366,9 +370,8 @@ namespace Pelvera.SharePoint.Core {
                                                 LogManager.GetLogger().WriteError(Guid.Empty, "SPSearchRequestHandler.SoapHandler", "ProcessStandardSearchResult", "Handling multiple create date values", createdDateString, ex.Message);
                                             }
                                             try {
-                                                // If parsing fails, createdDate keeps its previous
-                                                // value: DateTime.MinValue for the first result,
-                                                // otherwise the date from an earlier result.
+                                                // If parsing fails, createdDate stays
+                                                // DateTime.MinValue.
                                                 createdDate = Convert.ToDateTime(createdDateString);
                                             } catch (Exception ex) {
                                                 LogManager.GetLogger().WriteError(Guid.Empty, "SPSearchRequestHandler.SoapHandler", "ProcessStandardSearchResult", "Parsing created date", createdDateString, ex.Message);
