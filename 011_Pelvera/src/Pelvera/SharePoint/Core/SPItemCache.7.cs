@@ -92,12 +92,10 @@ namespace Pelvera.SharePoint.Core
                                     {
                                         displayValue = null;
                                         DateTime result = DateTime.MinValue;
-                                        // The value is assigned from DateTime.Parse only when both
-                                        // the custom TryParse and the framework DateTime.TryParse
-                                        // are evaluated, and the framework parse has failed. When
-                                        // the framework parse succeeds, result already holds the
-                                        // parsed value and the branch is skipped.
-                                        if (!string.IsNullOrEmpty(exposedValue) && TryParse(exposedValue.IgnoreTag(), out result) && !DateTime.TryParse(exposedValue.IgnoreTag(), out result))
+                                        // The framework DateTime.TryParse is tried only when the
+                                        // custom TryParse fails, and DateTime.Parse only when both
+                                        // fail. The first parse that succeeds gives the value.
+                                        if (!string.IsNullOrEmpty(exposedValue) && !TryParse(exposedValue.IgnoreTag(), out result) && !DateTime.TryParse(exposedValue.IgnoreTag(), out result))
                                         {
                                             result = DateTime.Parse(exposedValue);
                                         }
