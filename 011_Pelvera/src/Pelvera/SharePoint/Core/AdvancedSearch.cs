@@ -126,6 +126,7 @@ namespace Pelvera.SharePoint.Core
                         rules.Add(AdvancedSearch.AddFilterForSharePoint(property.locgicalOpertor, property.propertyInfo, property.value, property.operatorName, rulecount));
                         rulecount++;
                     }
+                    rules.RemoveAll(item => item == null);
                     if (rules.Count > 0)
                     {
                         searchRulesSettings.Rules.Clear();
@@ -229,6 +230,7 @@ namespace Pelvera.SharePoint.Core
                         rules.Add(AdvancedSearch.AddFilterForSharePoint2013(property.locgicalOpertor, property.propertyInfo, property.value, property.operatorName, rulecount));
                         rulecount++;
                     }
+                    rules.RemoveAll(item => item == null);
                     if (rules.Count > 0)
                     {
 
@@ -396,6 +398,7 @@ namespace Pelvera.SharePoint.Core
                         rules.Add(AdvancedSearch.AddFilterForSharePoint2013(property.locgicalOpertor, property.propertyInfo, property.value, property.operatorName, rulecount));
                         rulecount++;
                     }
+                    rules.RemoveAll(item => item == null);
                     if (rules.Count > 0)
                     {
 
