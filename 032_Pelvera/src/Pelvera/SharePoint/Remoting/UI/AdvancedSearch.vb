@@ -796,7 +796,7 @@ Public Class AdvancedSearch
             If Not String.IsNullOrEmpty(searchRulesSettings.Scope) Then
                 If CheckScopeExists(scopes, errorMessage, searchRulesSettings.Scope, String.Empty) Then
                     'Built scope query.
-                    _query.Append(" And (" & StringFormat.DoubleQuotes("Scope") & " = " & StringFormat.Quotes(searchRulesSettings.Scope) & ")")
+                    _query.Append(IIf(_query.Length > 0, " And (", "(") & StringFormat.DoubleQuotes("Scope") & " = " & StringFormat.Quotes(searchRulesSettings.Scope) & ")")
                 End If
             End If
         Catch ex As Exception
@@ -939,7 +939,7 @@ Public Class AdvancedSearch
                 If Not String.IsNullOrEmpty(queryText.ToString()) Then
                     queryText.AppendFormat(" AND NOT({0})", searchRulesSettings.NoneOfTheseWords)
                 Else
-                    queryText.Append(searchRulesSettings.NoneOfTheseWords)
+                    queryText.AppendFormat("NOT({0})", searchRulesSettings.NoneOfTheseWords)
                 End If
             End If
             ' WebUrl is set only on the REST path before this call. The path restriction is
@@ -1091,7 +1091,7 @@ Public Class AdvancedSearch
                     Case "Contains"
                         _refinerQuery = String.Format("{0}{1}:{2*}", strAndOr, propertyInfo.PropertyInternalName, value)
                     Case "!=", "Dose not contain"
-                        _refinerQuery = String.Format("{0}{1}:NOT{2}", strAndOr, propertyInfo.PropertyInternalName, value)
+                        _refinerQuery = String.Format("{0}{1}:NOT({2})", strAndOr, propertyInfo.PropertyInternalName, value)
                 End Select
                 _displayQuery = String.Format("{0}[{1}] {2} {3}", strAndOr, propertyInfo.PropertyDisplayName, operatorValue, StringFormat.Quotes(value))
             End If
