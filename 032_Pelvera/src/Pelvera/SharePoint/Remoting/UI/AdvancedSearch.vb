@@ -776,6 +776,7 @@ Public Class AdvancedSearch
                     allRules.Add(AddFilterForSharePoint(pc.locgicalOpertor, pc.propertyInfo, pc.value, pc.operatorName, index))
                     index += 1
                 Next
+                allRules.RemoveAll(Function(item) item Is Nothing)
                 If allRules.Count > 0 Then
                     searchRulesSettings.Rules.Clear()
                     For Each _rule As RuleInfo In allRules
@@ -955,6 +956,7 @@ Public Class AdvancedSearch
                     tempRules.Add(AddFilterForSharePoint2013(pc.locgicalOpertor, pc.propertyInfo, pc.value, pc.operatorName, index))
                     index += 1
                 Next
+                tempRules.RemoveAll(Function(item) item Is Nothing)
                 If tempRules.Count > 0 Then
                     searchRulesSettings.Rules.Clear()
                     For Each _rule As RuleInfo In tempRules
