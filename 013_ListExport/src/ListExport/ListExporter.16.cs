@@ -765,10 +765,11 @@ namespace ListExport
                         foreach (SharingLinkInfo item in SharingLinks)
                         {
                             Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.bba(), ExportStrings.bct(), item.LinkKind.ToString(), item.Url != null ? item.Url : ExportStrings.bcu());
-                            // Keys are link kinds, so two links of the same kind make Add throw;
-                            // earlier links are kept, later ones are lost. A missing URL is stored
+                            // Keys are link kinds, so only the first link of each kind is kept
+                            // and the rest of the links are still read. A missing URL is stored
                             // as an empty string.
-                            shareUsersLink.Add(item.LinkKind.ToString(), item.Url == null ? "" : item.Url);
+                            if (!shareUsersLink.ContainsKey(item.LinkKind.ToString()))
+                                shareUsersLink.Add(item.LinkKind.ToString(), item.Url == null ? "" : item.Url);
                         }
                     }
                 }
