@@ -408,6 +408,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 While outputString <> ""
                     Try
                         intIndex = outputString.IndexOf(vbCrLf & "<li", 2)
+                        If -1 = intIndex Then Exit While
                         nextIndex = intIndex + 2
                         nameLength = intIndex - 6
                         metadataName = String.Empty
@@ -681,6 +682,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     While docList <> ""
                         Try
                             startIndex = docList.IndexOf(vbCrLf & "<li", 2)
+                            If -1 = startIndex Then Exit While
 
                             'get metadata name
                             metadataName = docList.Substring(6, startIndex - 6)
@@ -2139,6 +2141,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         ' step over that CRLF, leaving the value line starting with "<li>", which
                         ' offset 4 skips.
                         startIndex = docList.IndexOf(vbCrLf & "<li", 2)
+                        If -1 = startIndex Then Exit While
 
                         'get metadata name
                         metadataName = docList.Substring(6, startIndex - 6)
@@ -2229,6 +2232,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 While docList <> ""
                     Try
                         startIndex = docList.IndexOf(vbCrLf & "<li", 2)
+                        If -1 = startIndex Then Exit While
 
                         'get metadata name
                         metadataName = docList.Substring(6, startIndex - 6)
@@ -2309,6 +2313,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 While docList <> ""
                     Try
                         startIndex = docList.IndexOf(vbCrLf & "<li", 2)
+                        If -1 = startIndex Then Exit While
 
                         'get metadata name
                         metadataName = docList.Substring(6, startIndex - 6)
@@ -2393,6 +2398,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 While docList <> ""
                     Try
                         startIndex = docList.IndexOf(vbCrLf & "<li", 2)
+                        If -1 = startIndex Then Exit While
                         nextIndex = startIndex + 2
                         nameLength = startIndex - 6
                         metadataName = String.Empty
