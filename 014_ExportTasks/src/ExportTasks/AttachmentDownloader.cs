@@ -472,7 +472,7 @@ namespace ExportTasks
                 fileUrl = new Uri(new Uri(siteUrl), qx.__n35486bd99d56c30be7b46863()).OriginalString;
                 // Decoding before taking the substring means the relative path handed to the
                 // legacy call holds unescaped characters.
-                fileUrl = HttpUtility.UrlDecode(fileUrl);
+                fileUrl = Uri.UnescapeDataString(fileUrl);
                 // Assumes fileUrl starts with siteUrl; a shorter result throws and is reported as
                 // a failed download.
                 relativeUrl = fileUrl.Substring(siteUrl.Length).TrimStart('/');
