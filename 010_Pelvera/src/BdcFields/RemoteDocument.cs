@@ -1172,9 +1172,9 @@ namespace BdcFields
             if (value == null || value == string.Empty)
             {
                 value = field.ParentName;
-                // The first date kind switches to type 'S' when it falls back, so the fallback
+                // The date kinds switch to type 'S' when they fall back, so the fallback
                 // text is not sent typed as a date.
-                if (field.Kind == ResourceStrings.asp())
+                if (field.Kind == ResourceStrings.asp() || field.Kind == ResourceStrings.asq() || field.Kind == ResourceStrings.asr())
                     valueType = 'S';
                 if (field.Kind == ResourceStrings.atd())
                     value = null;
