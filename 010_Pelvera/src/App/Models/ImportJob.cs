@@ -2186,8 +2186,8 @@ namespace App.Models
         /// <param name="taskType">The task type.</param>
         public void OpenMappingDataReader(string filePath, string taskType)
         {
-            // Must run before BuildRowDictionary. The connection stays open for the reader.
-            // CloseOleDbReader closes only the reader.
+            // Must run before BuildRowDictionary. The connection stays open for the reader, and
+            // CloseOleDbReader closes it with the reader.
             try
             {
                 if (!File.Exists(filePath))
@@ -2203,19 +2203,29 @@ namespace App.Models
                     string query = string.Empty;
                     connectionString = new StringBuilder(ExportContracts.FileConnectionBuilder.PNbtMZ(filePath, ref errorMessage));
                     connection = new OleDbConnection(connectionString.ToString());
-                    connection.Open();
-                    // The alternate query is used only for the bfw and bfo task types, and only
-                    // when the base flag is set.
-                    if ((taskType == Messages.bfw() || taskType == Messages.bfo()) && base.__nccce10372b1a008d6c86f717())
+                    try
                     {
-                        query = Messages.cuj();
+                        connection.Open();
+                        // The alternate query is used only for the bfw and bfo task types, and only
+                        // when the base flag is set.
+                        if ((taskType == Messages.bfw() || taskType == Messages.bfo()) && base.__nccce10372b1a008d6c86f717())
+                        {
+                            query = Messages.cuj();
+                        }
+                        else
+                        {
+                            query = Messages.ceq();
+                        }
+                        command = new OleDbCommand(query, connection);
+                        mappingDataReader = command.ExecuteReader(CommandBehavior.CloseConnection);
                     }
-                    else
+                    catch
                     {
-                        query = Messages.ceq();
+                        if (command != null)
+                            command.Dispose();
+                        connection.Dispose();
+                        throw;
                     }
-                    command = new OleDbCommand(query, connection);
-                    mappingDataReader = command.ExecuteReader();
                 }
             }
             catch (Exception ex)
@@ -2299,8 +2309,8 @@ namespace App.Models
             {
                 if (mappingDataReader != null)
                 {
-                    // Closes only the reader. Safe to call when OpenMappingDataReader never opened
-                    // one.
+                    // Closing the reader closes its connection. Safe to call when
+                    // OpenMappingDataReader never opened one.
                     mappingDataReader.Close();
                 }
             }
