@@ -345,6 +345,10 @@ namespace Export.Data
                 {
                     importedTable = OpenXmlManager.GetExtractedMetadataTable(BatchFilePath, DataSheetName, 1, 1, ref logmsg);
                     totalrows = OpenXmlManager.GetRowCount(BatchFilePath, DataSheetName, ref logmsg);
+                    if (!string.IsNullOrEmpty(logmsg) || importedTable == null)
+                    {
+                        throw new System.Exception(logmsg);
+                    }
                 }
                 catch
                 {
