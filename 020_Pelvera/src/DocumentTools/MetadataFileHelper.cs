@@ -419,10 +419,8 @@ namespace DocumentTools
             else if (filePath.EndsWith(".xlsx", StringComparison.InvariantCultureIgnoreCase))
             {
                 m_ParsedDataTable.Rows.Clear();
-                // For xlsx a start of 0 and a start of 1 both read from sheet row 2, so the first
-                // data row is the same either way.
-                if (startIndex == 0)
-                    startIndex = startIndex + 1;
+                // For xlsx a start of 0 reads from sheet row 2 and a start of 50 from sheet row 52.
+                startIndex = startIndex + 1;
                 if (startIndex == 1)
                 {
                     m_ParsedDataTable.Columns.Clear();
