@@ -338,6 +338,7 @@ namespace DocumentTools
                             Pelvera.Windows.Application.Text.StringFormat.Quotes(m_FilePath);
                         error = true;
                     }
+                    string countColumnName = m_ParsedDataTable.Columns[0].ColumnName;
                     // Decode all the columns
                     if (!error)
                     {
@@ -347,8 +348,9 @@ namespace DocumentTools
                         }
                     }
                     // The column count is taken even when the Destination Path check has failed;
-                    // the error still throws afterwards.
-                    noofRows = FileReader.CountColumnValues(this, m_ParsedDataTable.Columns[0].ColumnName);
+                    // the error still throws afterwards. It names the first column as stored,
+                    // before decoding.
+                    noofRows = FileReader.CountColumnValues(this, countColumnName);
 
                 }
             }
