@@ -232,10 +232,10 @@ namespace Pelvera.XPlica.Exporting.Model
                     if (string.Equals(operatorName, br.adb(), StringComparison.InvariantCultureIgnoreCase)
                         || string.Equals(operatorName, br.adc(), StringComparison.InvariantCultureIgnoreCase))
                     {
-                        // Removing the operator text shortens rightStatement, but
-                        // indexOperatorStart still refers to the original string, so the value cut
-                        // below is taken at the old offset.
+                        // Removing the operator text shortens rightStatement, so the value cut
+                        // below starts at its beginning.
                         rightStatement = rightStatement.Replace(operatorName, "").Trim();
+                        indexOperatorStart = 0;
                     }
 
                     int valueLenght = rightStatement.Length - indexOperatorStart;
