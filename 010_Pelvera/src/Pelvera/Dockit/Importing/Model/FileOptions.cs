@@ -235,11 +235,10 @@ namespace Pelvera.Dockit.Importing.Model
             {
                 if (!rowExists)
                 {
-                    return DocumentStatusOptions.CheckOut;
+                    return DocumentStatusOptions.CheckIn;
                 }
-                // This getter returns CheckOut when no row exists but CheckIn when the column is
-                // DBNull. Because the setter stores CheckIn as DBNull, a row that exists reads as
-                // CheckIn by default.
+                // Because the setter stores CheckIn as DBNull, a row that exists reads as CheckIn
+                // by default, as does a missing row.
                 m_FieldName = LocalizableString.StretchWidthAction;
                 if (DBNull.Value.Equals(m_DataRow[m_FieldName]))
                 {
