@@ -125,12 +125,12 @@ namespace Export.Data {
         /// <summary>
         /// An empty cell reads as CheckIn, and the setter stores CheckIn as an empty cell, so
         /// CheckIn survives a round trip. When __n454c6f140f66666ed64a6c90() returns false, this
-        /// getter returns CheckOut instead.
+        /// getter returns CheckIn too.
         /// </summary>
         public global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions DocumentStatus {
             get {
                 if (!(__n454c6f140f66666ed64a6c90())) {
-                    return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckOut;
+                    return global::Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions.CheckIn;
                 }
                 QcuuO = FieldNames.bbc();
                 if ((System.DBNull.Value.Equals(__nbfcebf0c7665626a77e0be88[QcuuO]))) {
