@@ -63,6 +63,29 @@ namespace ListExporter.Tests
         }
 
         [Fact]
+        public void RuleWithoutJoinAfterEarlierRules_KeepsTheirCondition()
+        {
+            string open = StringTable.ReadStringAt2488Len14(), close = StringTable.ReadStringAt2600Len16();
+            ExportRules joined = Rule("Title", StringTable.б());
+            joined = new ExportRules(StringTable.в() + " " + joined.DisplayRule, StringTable.в() + " " + joined.InternalRule);
+
+            // After a single rule, and after a chain of two joined rules, a rule with no join keeps the query built so far.
+            foreach (var rules in new[]
+            {
+                new List<ExportRules> { Rule("DueDate", StringTable.б()), Rule("Title", StringTable.б()) },
+                new List<ExportRules> { Rule("DueDate", StringTable.б()), joined, Rule("Title", StringTable.б()) },
+            })
+            {
+                string query = BuildQuery(rules, out bool skipped);
+
+                Assert.False(skipped);
+                Assert.StartsWith(open, query);
+                string condition = query.Substring(open.Length, query.Length - open.Length - close.Length);
+                Assert.Equal(new[] { "Prepare budget" }, site.QueryTitles(StandInSite.ListTitle, "<Where>" + condition + "</Where>"));
+            }
+        }
+
+        [Fact]
         public void RuleOnAFieldTheListDoesNotHave_GivesNoFieldReference()
         {
             var rules = new List<ExportRules> { Rule("NoSuchColumn", StringTable.б()) };
