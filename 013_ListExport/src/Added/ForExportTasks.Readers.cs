@@ -55,11 +55,11 @@ namespace Pa3cjZ
             this.sheetName = sheetName;
         }
 
-        /// <summary>The data row at the 0-based index.</summary>
+        /// <summary>The data row at the 0-based index (sheet row index + 2).</summary>
         public DataTable ReadPage(int startIndex)
         {
             string message = string.Empty;
-            return OpenXmlManager.GetExtractedMetadataTable(fileName, sheetName, startIndex + 1, 1, ref message);
+            return OpenXmlManager.GetExtractedMetadataTable(fileName, sheetName, startIndex + 2, 1, ref message);
         }
     }
 }

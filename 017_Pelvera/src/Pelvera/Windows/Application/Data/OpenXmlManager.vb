@@ -57,7 +57,8 @@ Namespace Pelvera.Windows.Application.Data
         End Function
 
         ''' <summary>
-        ''' The column names and count data rows from the 1-based data row startIndex on.
+        ''' The column names and the data rows among count sheet rows from the 1-based sheet row startIndex
+        ''' on, as the paging callers pass it (row 1 holds the column names, so (1, 1) reads the names alone).
         ''' </summary>
         Public Shared Function GetExtractedMetadataTable(ByVal filePath As String, ByVal sheetName As String, ByVal startIndex As Integer, ByVal count As Integer, ByRef errorMessage As String) As DataTable
             Dim table As New DataTable()
@@ -77,8 +78,8 @@ Namespace Pelvera.Windows.Application.Data
                     table.Columns.Add(columnName)
                     columnNumber += 1
                 Next
-                Dim lastIndex As Long = System.Math.Min(CLng(startIndex) + count - 1, rows.Count - 1)
-                For index As Long = System.Math.Max(startIndex, 1) To lastIndex
+                Dim lastIndex As Long = System.Math.Min(CLng(startIndex) + count - 2, rows.Count - 1)
+                For index As Long = System.Math.Max(startIndex - 1, 1) To lastIndex
                     Dim values As List(Of String) = rows(CInt(index))
                     Dim row As DataRow = table.NewRow()
                     For column As Integer = 0 To System.Math.Min(values.Count, table.Columns.Count) - 1
@@ -246,7 +247,7 @@ Namespace Pelvera.Windows.Application.Data
         Private _sheetName As String
 
         ''' <summary>
-        ''' The column names and the one data row at the 1-based rowIndex of the sheet Initialize opened
+        ''' The column names and the data row at the 1-based sheet row rowIndex of the sheet Initialize opened
         ''' (the other version's preview reads, 010 App.Models and Export.Data ImportJob).
         ''' </summary>
         Public Function GetExtractedMetadataTable(ByVal rowIndex As Integer) As DataTable
