@@ -616,9 +616,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         if (_searchDate.Contains(Compat.EvaluateFormula_Types_File()))
                                         {
                                             _searchDate = ValueFromSource(_searchDate.Substring(0, _searchDate.LastIndexOf('.')), Compat.EvaluateFormula_Types_Default(), null, filepath);
-                                            // Unlike the source date above, these values are
-                                            // parsed with the invariant culture.
-                                            _latedDate = DateTime.Parse(_searchDate, CultureInfo.InvariantCulture);
+                                            // As for the source date above, file values are
+                                            // parsed with the current culture they are written in.
+                                            _latedDate = DateTime.Parse(_searchDate, CultureInfo.CurrentCulture);
                                         }
                                         else if (_searchDate.Contains(Compat.EvaluateFormula_Types_MetaData()))
                                         {
