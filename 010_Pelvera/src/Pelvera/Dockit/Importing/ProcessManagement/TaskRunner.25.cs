@@ -623,10 +623,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         else if (_searchDate.Contains(Compat.EvaluateFormula_Types_MetaData()))
                                         {
                                             _searchDate = ValueFromSource(_searchDate.Substring(0, _searchDate.LastIndexOf('.')), Compat.EvaluateFormula_SourceType_MetaData(), _metadata, filepath);
-                                            // An _sDateformat that is empty (for example, with no
-                                            // task settings) is passed to ParseExact, which then
-                                            // throws and is reported below.
-                                            if (string.Equals(_sDateformat, Compat.DateTime.STSdd_MM_yyyy_Format(), StringComparison.InvariantCultureIgnoreCase))
+                                            // _sDateformat is set only for the day functions, so
+                                            // it is empty here and the value gets the loose parse,
+                                            // as the main value does with no format.
+                                            if (string.IsNullOrEmpty(_sDateformat) || string.Equals(_sDateformat, Compat.DateTime.STSdd_MM_yyyy_Format(), StringComparison.InvariantCultureIgnoreCase))
                                             {
                                                 _latedDate = DateTime.Parse(_searchDate, CultureInfo.InvariantCulture);
                                             }
