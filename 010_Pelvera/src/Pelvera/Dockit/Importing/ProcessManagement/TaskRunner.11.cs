@@ -800,9 +800,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     _isQualifiedForLastImport = true;
                     if (mdObj.IsSharePointMetadataObject()) // SharePoint doucemnt
                     {
-                        // This parse uses the invariant culture, while the last-import parse above
-                        // uses the current culture.
-                        if (!DateTime.TryParse(mdObj.LastModifiedDate().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out changedOn))
+                        // Like the last-import parse above, this parse uses the current culture
+                        // the date text is written in.
+                        if (!DateTime.TryParse(mdObj.LastModifiedDate().ToString(), CultureInfo.CurrentCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out changedOn))
                         {
                             // Log meassge.
                             changedOn = DateTime.UtcNow;
