@@ -127,10 +127,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                     if (ofolder.imported)
                     {
-                        // The created time is parsed with the invariant culture, while the
-                        // modified time above uses the current culture, so both stored values must
-                        // match those formats.
-                        if (!DateTime.TryParse(ofolder.sourceCreatedTime.ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out lCreatedTime))
+                        // Like the modified time above, the created time is parsed with the
+                        // current culture its text is written in.
+                        if (!DateTime.TryParse(ofolder.sourceCreatedTime.ToString(), CultureInfo.CurrentCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out lCreatedTime))
                         {
                             lCreatedTime = DateTime.UtcNow;
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(_EventIdentifier, _MessageCategory, _MessageInvalidImportedDateCreated, ofolder.destinationItemPath);
