@@ -1301,17 +1301,17 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     {
                         // Folder errors use the folder's URL. For a file, a skip is told apart
                         // from an error only by Result 20.
-                        IncrementFolderError(index, listInfo.Url, sPath, folderInfo.Url, errorMessage);
+                        IncrementFolderError(index, listInfo != null ? listInfo.Url : null, sPath, folderInfo.Url, errorMessage);
                     }
                     else
                     {
                         if (logData.Result == 20)
                         {
-                            IncrementFileIgnored(index, listInfo.Url, size);
+                            IncrementFileIgnored(index, listInfo != null ? listInfo.Url : null, size);
                         }
                         else
                         {
-                            IncrementFileError(index, listInfo.Url, size);
+                            IncrementFileError(index, listInfo != null ? listInfo.Url : null, size);
                         }
                     }
                 }
