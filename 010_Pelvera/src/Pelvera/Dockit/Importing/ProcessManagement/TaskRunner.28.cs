@@ -647,7 +647,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
                 catch (SoapException se)
                 {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ProtectedStrings.LogSource(), "RetrieveAllFiles : {0} : {1}", new object[] { se.Detail.Value, destinationFolder.GetUrl() });
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ProtectedStrings.LogSource(), "RetrieveAllFiles : {0} : {1}", new object[] { se.Detail != null ? se.Detail.InnerText : se.Message, destinationFolder.GetUrl() });
 
                 }
                 catch (Exception e)
@@ -692,7 +692,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
                 catch (SoapException se)
                 {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ProtectedStrings.LogSource(), "RetrieveAllFolders : {0} : {1}", new object[] { se.Detail.Value, destinationFolder.GetUrl() });
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(ProtectedStrings.LogSource(), "RetrieveAllFolders : {0} : {1}", new object[] { se.Detail != null ? se.Detail.InnerText : se.Message, destinationFolder.GetUrl() });
 
                 }
                 catch (Exception e)
