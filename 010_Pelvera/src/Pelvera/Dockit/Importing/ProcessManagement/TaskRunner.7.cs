@@ -759,12 +759,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
             if ((_x64updater != null) && _x64updater.CanUpdateSystemMetadata)
             {
-                // These checks are joined with OR, so the block runs whenever either id is
-                // non-empty or not the null marker. In practice it runs for almost any input,
-                // including empty ids.
-                if (!string.Equals(fileCreatedById, Names.ContentNull, StringComparison.InvariantCultureIgnoreCase) ||
-                        !string.IsNullOrEmpty(fileCreatedById) || !string.Equals(fileModifiedById, Names.ContentNull, StringComparison.InvariantCultureIgnoreCase) ||
-                        !string.IsNullOrEmpty(fileModifiedById))
+                // The block runs when at least one id is non-empty and not the null marker.
+                if ((!string.Equals(fileCreatedById, Names.ContentNull, StringComparison.InvariantCultureIgnoreCase) &&
+                        !string.IsNullOrEmpty(fileCreatedById)) || (!string.Equals(fileModifiedById, Names.ContentNull, StringComparison.InvariantCultureIgnoreCase) &&
+                        !string.IsNullOrEmpty(fileModifiedById)))
                 {
                     if (_mappingSettings != null)
                     {
