@@ -996,7 +996,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         if ((effectiveRights & srcPermissionValue) == srcPermissionValue)
                                         {
                                             // One NTFS right can map to several SharePoint levels,
-                                            // separated by commas. The pieces are not trimmed.
+                                            // separated by commas.
                                             destPermissionValue.AddRange(destinationPermissions.Destination.Split(','));
                                         }
                                     }
@@ -1016,9 +1016,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                             if (destPermissionValue.Count > 0)
                             {
-                                // Duplicate level names from overlapping mappings are added only
-                                // once.
-                                foreach (string roleDef in destPermissionValue.Distinct().ToList())
+                                // Level names are trimmed, and duplicates from overlapping
+                                // mappings are added only once.
+                                foreach (string roleDef in destPermissionValue.Select(r => r.Trim()).Distinct().ToList())
                                 {
                                     Microsoft.SharePoint.Client.RoleDefinition roleDefinition = null;
 
