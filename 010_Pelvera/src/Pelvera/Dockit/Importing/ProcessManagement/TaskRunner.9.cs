@@ -533,6 +533,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     try
                     {
                         GroupCollection userCollection = site.RootWeb.SiteGroups;
+                        context.Load(principal);
                         context.Load(userCollection);
                         context.ExecuteQuery();
                         foreach (Microsoft.SharePoint.Client.Group group in userCollection)
