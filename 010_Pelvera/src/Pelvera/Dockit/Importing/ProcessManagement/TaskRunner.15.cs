@@ -47,6 +47,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             bool isTargetValid = true;
             bool BuildLibraryDirectories = false;
             bool isFolderCreated = false;
+            bool isListRetrieved = false;
             int entryIndex = 0;
             string sourcePath = String.Empty;
             string destinationPath = String.Empty;
@@ -85,6 +86,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                         // also counts. For example, with a previous path of
                         // "/sites/a/Docs", "/sites/a/Docs2" reconnects, while "/sites/a/Docs/Sub"
                         // has one more slash and reuses the cached _list and _web.
+                        isListRetrieved = true;
                         SPRequestManager migratorRequestManager = new SPRequestManager(_credential, GetRequestParity(), (SPAuthenticationMode)_authentication, _provider, null, ((_taskType.StartsWith("UpdateTask")) || (_taskType.StartsWith("MigrationTask"))) ? true : false);
                         migratorRequestManager.RequestProgressVisibility = false;
 
@@ -259,8 +261,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 }
                 else
                 {
-                    //Get List Details of source and destination
-                    if (!_runnerListDetails.ContainsKey(_list.ServerRelativeUrl))
+                    // A library object retrieved again for a URL already cached is set up too.
+                    if (isListRetrieved || !_runnerListDetails.ContainsKey(_list.ServerRelativeUrl))
                     {
                         //Date and Time Format
                         _list.SetDateFormat(_dateFormat);
@@ -277,6 +279,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                             _list.ByPassCache(true);
                         else
                             _list.ByPassCache(false);
+                    }
+                    //Get List Details of source and destination
+                    if (!_runnerListDetails.ContainsKey(_list.ServerRelativeUrl))
+                    {
                         _hasUserHavePermission = DoesUserHavePermission();
                         ListDetailsCache listsdetails = new ListDetailsCache(_list, _columns, _taskSettings.MappingMetadata, _mappingSettings, "", "");
                         _runnerListDetails.Add(_list.ServerRelativeUrl, listsdetails);
