@@ -1,7 +1,9 @@
 using System;
+using System.Globalization;
 using System.IO;
 using System.Reflection;
 using System.Runtime.Serialization;
+using System.Threading;
 using DocumentFormat.OpenXml.Packaging;
 using DocumentFormat.OpenXml.Wordprocessing;
 using Microsoft.SharePoint.Client;
@@ -97,6 +99,39 @@ namespace Importer.Tests
                 .Invoke(runner, new object[] { null, new Pelvera.SharePoint.Lists.RemoteFolder(list, ImporterSite.LibraryUrl), _site.Source });
 
             Assert.Equal(adminId, modifiedBy.FieldValue);
+        }
+
+        /// <summary>
+        /// The days-between formula (gettimetostring) on a file's created date under a day-first culture: the date,
+        /// which the file's properties give as text of the current culture, is read in that culture (TaskRunner.25).
+        /// </summary>
+        [Fact]
+        public void DaysSinceTheFilesCreatedDateUnderADayFirstCulture()
+        {
+            DateTime created = new DateTime(2020, 5, 25).Add(DateTime.Now.TimeOfDay);
+            string report = Path.Combine(_site.Source, "dated.docx");
+            using (WordprocessingDocument document = WordprocessingDocument.Create(report, DocumentFormat.OpenXml.WordprocessingDocumentType.Document))
+            {
+                document.AddMainDocumentPart().Document = new Document(new Body());
+                document.PackageProperties.Created = created.ToUniversalTime();
+            }
+            TaskRunner runner = _site.Runner("Formula", TaskTypeValue.ContentImport);
+            runner.ErrorList = new System.Data.DataTable();
+            foreach (string column in new[] { "Field", "Position", "Remarks" })
+                runner.ErrorList.Columns.Add(column);
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("en-GB");
+            try
+            {
+                object[] arguments = { "gettimetostring", "Now" + Compat.EvaluateFormula_SplitRegx() + "DateCreated." + Compat.EvaluateFormula_Types_File(), null, report, null };
+                string days = (string)typeof(TaskRunner).GetMethod("SolveFormula", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(runner, arguments);
+
+                Assert.Equal((DateTime.Now.Date - created.Date).Days.ToString(), days);
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
         }
     }
 }
