@@ -133,5 +133,25 @@ namespace Importer.Tests
                 Thread.CurrentThread.CurrentCulture = culture;
             }
         }
+
+        /// <summary>
+        /// The days-between formula on a date of the item's metadata row, with no date format set for the task: the date
+        /// is read without a format, as the formula's main value is (TaskRunner.25).
+        /// </summary>
+        [Fact]
+        public void DaysSinceAMetadataDateWithNoDateFormat()
+        {
+            DateTime due = new DateTime(2020, 5, 25).Add(DateTime.Now.TimeOfDay);
+            TaskRunner runner = _site.Runner("Formula", TaskTypeValue.ContentImport);
+            runner.ErrorList = new System.Data.DataTable();
+            foreach (string column in new[] { "Field", "Position", "Remarks" })
+                runner.ErrorList.Columns.Add(column);
+            var metadata = new System.Collections.Generic.Dictionary<string, object> { { "Due", due.ToString(CultureInfo.InvariantCulture) } };
+
+            object[] arguments = { "gettimetostring", "Now" + Compat.EvaluateFormula_SplitRegx() + "Due." + Compat.EvaluateFormula_Types_MetaData(), metadata, "", null };
+            string days = (string)typeof(TaskRunner).GetMethod("SolveFormula", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(runner, arguments);
+
+            Assert.Equal((DateTime.Now.Date - due.Date).Days.ToString(), days);
+        }
     }
 }
