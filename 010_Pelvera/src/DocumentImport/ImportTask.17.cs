@@ -54,12 +54,13 @@ namespace DocumentImport
 
                     // The condition treats a row as needing a new connection when the task type
                     // starts with the skipped prefix, when no library is open yet, when the
-                    // location lies outside the last library URL, or when it is a sibling at the
-                    // same path depth as that URL (same count of '/' but a different length). Any
-                    // other location beneath the current library reuses the open connection and
-                    // library.
+                    // location lies outside the last library URL (a location that shares its
+                    // prefix without a following '/' counts as outside), or when it is a sibling at
+                    // the same path depth as that URL (same count of '/' but a different length).
+                    // Any other location beneath the current library reuses the open connection
+                    // and library.
                     if (TaskType.StartsWith(Messages.SkippedTaskPrefix()) || ResultStream == null
-                        || !_location.StartsWith(ExportFormat, StringComparison.InvariantCultureIgnoreCase)
+                        || !(_location + "/").StartsWith(ExportFormat.TrimEnd('/') + "/", StringComparison.InvariantCultureIgnoreCase)
                         || (_location.StartsWith(ExportFormat, StringComparison.InvariantCultureIgnoreCase)
                             && ExportFormat.Length != _location.Length
                             && _location.Where(slash => slash == '/').Count() == ExportFormat.Where(slash => slash == '/').Count()))
