@@ -187,6 +187,7 @@ namespace DocumentImport
                 catch (System.Exception contentAndMetadataProcessException)
                 {
                     _exceptionMessage = contentAndMetadataProcessException.Message;
+                    ResultStream = null;
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ApplicationName(), Messages.ImportItemLogCategory(), Messages.ImportItemErrorMessage(), _location, contentAndMetadataProcessException.Message);
                 }
 
