@@ -190,9 +190,10 @@ namespace DocumentImport
                                 if (FileHelper.FileExists(sourcepath))  //is file
                                 {
                                     // System files are skipped with continue. This leaves the
-                                    // metadata sheet, the totals and the bottom progress step
-                                    // untouched, and the counter stays the same for the next row.
-                                    if (FileHelper.IsSystemFile(sourcepath)){continue;}
+                                    // metadata sheet and the totals untouched; progress is reported
+                                    // and the counter advanced here, as continue bypasses the
+                                    // progress step at the bottom of the loop.
+                                    if (FileHelper.IsSystemFile(sourcepath)){ReportProgress(Messages.CalculatingStatus(), counter, UIUpdateState.Calculation); counter++; continue;}
                                     totalFiles++;
                                     // The size is stored in the unit BytesToKilobytes returns, not
                                     // in raw bytes. All totals below use that same unit.
@@ -219,8 +220,8 @@ namespace DocumentImport
                                         else { ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.LogCategory(), Messages.LogErrorName(), Messages.SourceReadError(), counter, exdir.Message); }
                                     }
                                     // System folders are skipped like system files, with no
-                                    // metadata row and no progress step.
-                                    if (FileSystemHelper.IsSystemDirectory(sourcepath)){continue;}
+                                    // metadata row.
+                                    if (FileSystemHelper.IsSystemDirectory(sourcepath)){ReportProgress(Messages.CalculatingStatus(), counter, UIUpdateState.Calculation); counter++; continue;}
                                     // When permissions are inherited, the source folder itself is
                                     // counted as one folder. The progress entry later subtracts it
                                     // again, but the metadata row keeps it.
@@ -551,10 +552,10 @@ namespace DocumentImport
                                         if (FileHelper.FileExists(sourcepath))
                                         {
                                             // A system file is skipped with continue. The finally
-                                            // block still runs, but progress and counter are not
-                                            // advanced. counterlocal is advanced, so the next file
-                                            // is checked with its own position.
-                                            if (FileHelper.IsSystemFile(sourcepath)) { counterlocal++; continue; }
+                                            // block still runs; progress is reported and both
+                                            // counters are advanced here, so the next file is
+                                            // checked with its own position.
+                                            if (FileHelper.IsSystemFile(sourcepath)) { ReportProgress(Messages.CalculatingStatus(), counter, UIUpdateState.Calculation); counter++; counterlocal++; continue; }
                                             totalFiles++;
                                             totalFilesLength = BytesToKilobytes(FileHelper.GetFileSize(sourcepath));
                                             // Unlike the workbook branch, a single file writes no
@@ -592,7 +593,7 @@ namespace DocumentImport
                                             }
                                             // System folders are skipped just like system files,
                                             // with the same effect on the counters.
-                                            if (FileSystemHelper.IsSystemDirectory(sourcepath)) { counterlocal++; continue; }
+                                            if (FileSystemHelper.IsSystemDirectory(sourcepath)) { ReportProgress(Messages.CalculatingStatus(), counter, UIUpdateState.Calculation); counter++; counterlocal++; continue; }
                                             // Inherited permissions count the source folder itself
                                             // as one folder. Only the progress entry subtracts it
                                             // again.
@@ -819,9 +820,10 @@ namespace DocumentImport
                             // reference is cleared on every path.
                             row = null;
                         }
-                        // Progress is reported and both counters advance only for files that reach
-                        // this point. Files skipped for system attributes or missing keys have
-                        // already left the loop body.
+                        // Progress is reported and both counters advance here for files that reach
+                        // this point. Files skipped for system attributes or broken inheritance
+                        // advance them before they leave the loop body; files skipped for missing
+                        // keys advance only counterlocal.
                         ReportProgress(Messages.CalculatingStatus(), counter, UIUpdateState.Calculation);
                         counter++;
                         counterlocal++;
