@@ -619,6 +619,7 @@ namespace App.Importing
                     try
                     {
                         GroupCollection GroupCollection = ParentSite.RootWeb.SiteGroups;
+                        spSiteContext.Load(oPrinciple);
                         spSiteContext.Load(GroupCollection);
                         spSiteContext.ExecuteQuery();
                         foreach (Group item in GroupCollection)
