@@ -444,7 +444,7 @@ namespace App.Importing
                             // resolved.
                             if (userId == ImportMessages.UnknownUser() || userId == ImportMessages.UnknownGroup())
                             {
-                                // The check uses the shared created-by alternate type.
+                                // The check uses the created-by alternate type.
                                 if (this._settingProfile.MetadataSettings.AlternateFileCreatedByType == AlternatevlaueType.Constant)
                                 {
                                     message = ImportMessages.SetDefaultData() + Path + ImportMessages.SetDefaultCreatedByEnd();
@@ -642,9 +642,9 @@ namespace App.Importing
 
                             if (userId == ImportMessages.UnknownUser() || userId == ImportMessages.UnknownGroup())
                             {
-                                // This reads the created-by alternate type, not a modified-by one,
-                                // so both columns share one setting for the choice of fallback.
-                                if (this._settingProfile.MetadataSettings.AlternateFileCreatedByType == AlternatevlaueType.Constant)
+                                // The modified-by alternate type chooses the fallback, as the
+                                // created-by alternate type does for the created-by column.
+                                if (this._settingProfile.MetadataSettings.AlternateFileModifiedByType == AlternatevlaueType.Constant)
                                 {
                                     message = ImportMessages.SetDefaultData() + Path + ImportMessages.SetDefaultModifiedByEnd();
                                     isDefaultApplied = true;
