@@ -136,7 +136,7 @@ namespace DocumentImport {
                                     }
                                 }
                             } else {
-                                dateValue = DateTime.Parse(value, CultureInfo.InvariantCulture);
+                                dateValue = DateTime.Parse(value, CultureInfo.CurrentCulture);
                             }
                         }
                     }
@@ -416,7 +416,7 @@ namespace DocumentImport {
                                             // In this case a file token is resolved as a
                                             // quick-search property, like the main value.
                                             otherDateText = ResolvePropertyValue(otherDateText.Substring(0, otherDateText.LastIndexOf('.')), Constants.PROPERTYNAME_QUICKSEARCH, null, path);
-                                            otherDate = DateTime.Parse(otherDateText, CultureInfo.InvariantCulture);
+                                            otherDate = DateTime.Parse(otherDateText, CultureInfo.CurrentCulture);
                                         } else if (otherDateText.Contains(Constants.METADATA_PROPERTY)) {
                                             otherDateText = ResolvePropertyValue(otherDateText.Substring(0, otherDateText.LastIndexOf('.')), Constants.PROPERTYNAME_METADATA, metadataValues, path);
                                             // Metadata dates follow the same rule as the main
