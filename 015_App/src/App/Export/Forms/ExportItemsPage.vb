@@ -226,7 +226,7 @@ Namespace App.Export.Forms
                 End If
             Catch ex As SoapException
                 Logging.LogManager.Instance.WriteToLog(ReportStrings.fwf(), ReportStrings.dtv(),
-                rootPath, ex.Detail.Value, ex.Message)
+                rootPath, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), ex.Message)
             Catch ex As Exception
                 Logging.LogManager.Instance.WriteToLog(ReportStrings.fwf(), ReportStrings.dtw(),
                 rootPath, ex.Message)
