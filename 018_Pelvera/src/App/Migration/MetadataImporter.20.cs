@@ -656,7 +656,7 @@ namespace App.Migration
             }
             catch (System.Web.Services.Protocols.SoapException exp)
             {
-                errorMessage = exp.Detail.Value;
+                errorMessage = exp.Detail != null ? exp.Detail.InnerText : exp.Message;
                 ExportLogger.GetInstance().WriteToLog(Strings.LogCategoryConnection(), Strings.LogSoapConnectFailed(), new object[] { webPath, errorMessage, exp.Message });
             }
             catch (Exception exp)
