@@ -75,7 +75,7 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail.Value, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.chc(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     catch (Exception ex)
                     {
@@ -140,7 +140,7 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail.Value, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cha(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     catch (Exception ex)
                     {
@@ -201,7 +201,7 @@ namespace App.Migration
                     }
                     catch (System.Web.Services.Protocols.SoapException detail)
                     {
-                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail.Value, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
+                        Logging.ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.cgy(), detail.Detail != null ? detail.Detail.InnerText : detail.Message, FieldMappingSource.KsvQaZ().__n35486bd99d56c30be7b46863(), source.__na125081a0ea7a5c88b26f709(), target.__na125081a0ea7a5c88b26f709());
                     }
                     catch (Exception ex)
                     {
