@@ -70,7 +70,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 				{
 					LogManager.GetInstance().WriteToLog(XPlicaLogType.CurrentLogType.errorlog, ConfigurationManager.ExportFolderRuleDataFailed, new object[]
 				    {
-				        ex.Detail.Value,
+				        ex.Detail != null ? ex.Detail.InnerText : ex.Message,
 				        currentSPList.ParentWeb.Url,
 				        sourceSPFolder.AbsoluteUrl,
 				        destSPFolder.AbsoluteUrl
@@ -143,7 +143,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 				{
 					LogManager.GetInstance().WriteToLog(XPlicaLogType.CurrentLogType.errorlog, ConfigurationManager.ExportFolderMetadataRuleDataFailed, new object[]
 				    {
-				        ex.Detail.Value,
+				        ex.Detail != null ? ex.Detail.InnerText : ex.Message,
 				        currentSPList.ParentWeb.Url,
 				        sourceSPFolder.AbsoluteUrl,
 				        destSPFolder.AbsoluteUrl
@@ -213,7 +213,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 				{
 					LogManager.GetInstance().WriteToLog(XPlicaLogType.CurrentLogType.errorlog, ConfigurationManager.ExportItemRulesDataFailed, new object[]
 				    {
-				        ex.Detail.Value,
+				        ex.Detail != null ? ex.Detail.InnerText : ex.Message,
 				        currentSPList.ParentWeb.Url,
 				        sourceSPFolder.AbsoluteUrl,
 				        destSPFolder.AbsoluteUrl
