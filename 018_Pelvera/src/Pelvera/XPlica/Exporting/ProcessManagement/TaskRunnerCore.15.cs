@@ -624,7 +624,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // SoapException details come from the Detail node rather than Message, because
                     // the Detail node holds the server's fault text.
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaMsg.errTitle, criticality: CriticalityEnum.Error,
-                    parameters: new object[] { _sEx.Detail.Value,
+                    parameters: new object[] { _sEx.Detail != null ? _sEx.Detail.InnerText : _sEx.Message,
                     _sourceList.ParentWeb.Url, sourceFolder.Url, destinationFolder.Url });
                 }
                 catch (Exception ex)
