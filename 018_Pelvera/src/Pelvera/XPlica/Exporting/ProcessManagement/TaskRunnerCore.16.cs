@@ -79,7 +79,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
       {
         // SOAP faults carry their message in Detail rather than Message, so they are logged
         // separately from other exceptions.
-        ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaMigrationSpace.ErrorLogCaption, XPlicaMigrationSpace.ErrorWhileEnumeratingFolder, soapEx.Detail.Value, this._sourceList.Server.Name, sourceFolder.DocumentID, destinationFolder.DocumentID);
+        ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaMigrationSpace.ErrorLogCaption, XPlicaMigrationSpace.ErrorWhileEnumeratingFolder, soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message, this._sourceList.Server.Name, sourceFolder.DocumentID, destinationFolder.DocumentID);
       }
       catch (Exception ex)
       {
@@ -175,7 +175,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
       }
       catch (SoapException soapEx)
       {
-        ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaMigrationSpace.ErrorLogCaption, XPlicaMigrationSpace.ErrorWhileEnumeratingItems, soapEx.Detail.Value, this._sourceList.Server.Name, sourceFolder.DocumentID, destinationFolder.DocumentID);
+        ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaMigrationSpace.ErrorLogCaption, XPlicaMigrationSpace.ErrorWhileEnumeratingItems, soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message, this._sourceList.Server.Name, sourceFolder.DocumentID, destinationFolder.DocumentID);
       }
       catch (Exception ex)
       {
