@@ -269,7 +269,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								}
 								catch (SoapException se)
 								{
-									_actionRemarks = se.Detail.Value;
+									_actionRemarks = se.Detail != null ? se.Detail.InnerText : se.Message;
 									ErrorLog.ActiveErrorLogWriter.WriteToLog(LogCategory.SoapException, Constants.SHAREPOINTEXCEPTION, _actionRemarks, se.Message);
 									continue;
 								}
