@@ -847,7 +847,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Web.Services.Protocols.SoapException soapEx)
             {
-                this.lastError = soapEx.Detail.Value;
+                this.lastError = soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message;
                 PluginManager.GetInstance().WriteToLog(TaskRunnerConstants.LogTraceLevelFailure, TaskRunnerConstants.ReadServerFolderException, serverPath, lastError, soapEx.Message);
             }
             catch (Exception ex)
@@ -885,7 +885,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Web.Services.Protocols.SoapException soapEx)
             {
-                this.lastError = soapEx.Detail.Value;
+                this.lastError = soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message;
                 PluginManager.GetInstance().WriteToLog(TaskRunnerConstants.LogTraceLevelFailure, TaskRunnerConstants.ReadServerPathException, serverOrClientFolderPath, lastError, soapEx.Message);
             }
             catch (Exception ex)
