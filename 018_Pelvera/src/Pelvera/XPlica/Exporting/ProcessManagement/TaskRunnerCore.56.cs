@@ -355,7 +355,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (System.Web.Services.Protocols.SoapException ex)
             {
                 errorMessage = ex.Message;
-                _actionRemarks = ex.Detail.Value;
+                _actionRemarks = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
 
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaListManagement15.Resources.MessageResourceStrings.WarningText, XPlicaListManagement15.Resources.MessageResourceStrings.ErrorWhileGettingListInstance, new object[] { url, _actionRemarks, ex.Message });
             }
@@ -395,7 +395,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (System.Web.Services.Protocols.SoapException ex)
             {
-                _actionRemarks = ex.Detail.Value;
+                _actionRemarks = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaListManagement15.Resources.MessageResourceStrings.WarningText, XPlicaListManagement15.Resources.MessageResourceStrings.ErrorWhileGettingObject, new object[] { url, _actionRemarks, ex.Message });
             }
             catch (Exception ex)
