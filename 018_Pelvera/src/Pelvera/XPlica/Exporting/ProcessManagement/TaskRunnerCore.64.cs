@@ -588,10 +588,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 			catch(System.Web.Services.Protocols.SoapException objSoapException)
 			{
-				// For SOAP faults the detail node's value is logged, since it carries the server's
+				// For SOAP faults the detail node's text is logged, since it carries the server's
 				// error text. Failures are logged and never rethrown, so the export continues
 				// without the choice values.
-				LogManager.GetLogger().WriteToLog(ResourceStrings.aaq(), ResourceStrings.azq(), objSoapException.Detail.Value);
+				LogManager.GetLogger().WriteToLog(ResourceStrings.aaq(), ResourceStrings.azq(), objSoapException.Detail != null ? objSoapException.Detail.InnerText : objSoapException.Message);
 			}
 			catch(Exception objException)
 			{
