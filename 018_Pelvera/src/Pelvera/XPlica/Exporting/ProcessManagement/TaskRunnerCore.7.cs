@@ -548,7 +548,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (SoapException ex)
             {
-                _actionRemarks = ex.Detail.Value;
+                _actionRemarks = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.MMProductName, Resources.MMFuncName_GetWeb, new object[] { url, _actionRemarks, ex.Message });
                
             }
