@@ -361,7 +361,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     // SOAP faults carry their text in Detail, so that is logged instead of
                     // Message.
-                    XPlicaLog.GetInstance().WriteToLog(Resource.FORMAT_ERROR, Resource.ERROR_PROCESS_DOCUMENTS, exception.Detail.Value
+                    XPlicaLog.GetInstance().WriteToLog(Resource.FORMAT_ERROR, Resource.ERROR_PROCESS_DOCUMENTS, exception.Detail != null ? exception.Detail.InnerText : exception.Message
                     , this.SourceListItem.ParentWeb.Url, sourceRootFolder.Url, destinationFolder.Url);
                 }
                 catch (Exception exception)
@@ -412,7 +412,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
                 catch (SoapException exception)
                 {
-                    XPlicaLog.GetInstance().WriteToLog(Resource.FORMAT_ERROR, Resource.ERROR_ENUMERATING_ITEMS, exception.Detail.Value
+                    XPlicaLog.GetInstance().WriteToLog(Resource.FORMAT_ERROR, Resource.ERROR_ENUMERATING_ITEMS, exception.Detail != null ? exception.Detail.InnerText : exception.Message
                     , this.SourceListItem.ParentWeb.Url, sourceRootFolder.Url, destinationFolder.Url);
                 }
                 catch (Exception exception)
@@ -460,7 +460,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
                 catch (SoapException exception)
                 {
-                    XPlicaLog.GetInstance().WriteToLog(Resource.FORMAT_ERROR, Resource.ERROR_ENUMERATING_CONTENTS, exception.Detail.Value
+                    XPlicaLog.GetInstance().WriteToLog(Resource.FORMAT_ERROR, Resource.ERROR_ENUMERATING_CONTENTS, exception.Detail != null ? exception.Detail.InnerText : exception.Message
                     , this.SourceListItem.ParentWeb.Url, sourceRootFolder.Url, destinationFolder.Url);
                 }
                 catch (Exception exception)
