@@ -923,9 +923,7 @@ namespace Pelvera.XPlica.Exporting
 				}
 				catch (SoapException ex4)
 				{
-					// Detail can be null on a SoapException, in which case this line throws out of
-					// the handler.
-					this.errorDetails = ex4.Detail.Value;
+					this.errorDetails = ex4.Detail != null ? ex4.Detail.InnerText : ex4.Message;
 					Tools.ApplicationLogService.WriteToLog("j8osm", "CheckSPConnections", new object[]
 					{
 						url,
@@ -966,7 +964,7 @@ namespace Pelvera.XPlica.Exporting
 			}
 			catch (SoapException ex)
 			{
-				this.errorDetails = ex.Detail.Value;
+				this.errorDetails = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
 				Tools.ApplicationLogService.WriteToLog("j8osm", "checkSPListPath", new object[]
 				{
 					url,
