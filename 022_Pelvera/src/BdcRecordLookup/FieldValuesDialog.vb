@@ -184,7 +184,7 @@ Partial Friend Class FieldValuesDialog
         Catch ex As System.Web.Services.Protocols.SoapException
             ' The SOAP catch must stay ahead of the general one; it logs the fault detail sent
             ' back by the server rather than the message.
-            ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, My.Resources.ErrGettingLookupValuesMethodName, ex.Detail.Value, Me.mappingData.ParentWizard().ConnectionProperty())
+            ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, My.Resources.ErrGettingLookupValuesMethodName, If(ex.Detail IsNot Nothing, ex.Detail.InnerText, ex.Message), Me.mappingData.ParentWizard().ConnectionProperty())
 
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog(Me.Name, My.Resources.ErrGettingLookupValuesMethodName, ex.Message, Me.mappingData.ParentWizard().ConnectionProperty())
