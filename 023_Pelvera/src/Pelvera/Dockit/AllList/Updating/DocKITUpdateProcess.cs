@@ -654,7 +654,7 @@ namespace Pelvera.DocKIT.AllList.Updating {
                 } catch (SoapException exp) {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(DocKITTaskName,
                     "Failed to PostSynchronizationSettingsLogInfo\nErrorMessage:{0}\nActionParameter:{1}",
-                    exp.Detail.Value, currentLogInfo.GetActionParameter());
+                    exp.Detail != null ? exp.Detail.InnerText : exp.Message, currentLogInfo.GetActionParameter());
                 } catch (Exception ex) {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(DocKITTaskName,
                     "Failed to PostSynchronizationSettingsLogInfo\nErrorMessage:{0}\nActionParameter:{1}",
@@ -689,7 +689,7 @@ namespace Pelvera.DocKIT.AllList.Updating {
                     isValidReportNameAlreadyExists = true;
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(DocKITTaskName,
                     "Failed to IsValidReportNameAlreadyExists\nErrorMessage:{0}\nActionParameter:{1}",
-                    exp.Detail.Value, currentLogInfo.GetActionParameter());
+                    exp.Detail != null ? exp.Detail.InnerText : exp.Message, currentLogInfo.GetActionParameter());
                 } catch (Exception ex) {
                     isValidReportNameAlreadyExists = true;
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(DocKITTaskName,
@@ -723,7 +723,7 @@ namespace Pelvera.DocKIT.AllList.Updating {
                 } catch (SoapException exp) {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(DocKITTaskName,
                     "Failed to MoveMappingTabIdToLogs\nErrorMessage:{0}\nActionParameter:{1}",
-                    exp.Detail.Value, currentLogInfo.GetActionParameter());
+                    exp.Detail != null ? exp.Detail.InnerText : exp.Message, currentLogInfo.GetActionParameter());
                 } catch (Exception ex) {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(DocKITTaskName,
                     "Failed to MoveMappingTabIdToLogs\nErrorMessage:{0}\nActionParameter:{1}",
