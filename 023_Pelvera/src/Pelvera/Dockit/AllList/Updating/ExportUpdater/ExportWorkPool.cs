@@ -121,7 +121,7 @@ namespace Pelvera.DocKIT.AllList.Updating.ExportUpdater
             {
                 // A SOAP fault keeps the server's error text in Detail rather than in Message, so
                 // Detail is what gets logged.
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(ExportServices.SOURCE, ExportServices.FAILED_NEW_LIST_FIELD, soapException.Detail.Value);
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(ExportServices.SOURCE, ExportServices.FAILED_NEW_LIST_FIELD, soapException.Detail != null ? soapException.Detail.InnerText : soapException.Message);
             }
             catch (Exception ex)
             {
