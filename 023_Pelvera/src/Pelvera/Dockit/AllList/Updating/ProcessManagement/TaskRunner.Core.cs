@@ -52,7 +52,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     // take the more cautious path.
                     doesFolderContainingItems = true;
 
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Resource.MessageCategory_Help, Resource.MessageType_DoesFolderContainingItems, soapException.Detail.Value, destinationFolder.ChannelFolderUrl);
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Resource.MessageCategory_Help, Resource.MessageType_DoesFolderContainingItems, soapException.Detail != null ? soapException.Detail.InnerText : soapException.Message, destinationFolder.ChannelFolderUrl);
                 }
                 catch (Exception exception)
                 {
@@ -89,7 +89,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 }
                 catch (System.Web.Services.Protocols.SoapException soapException)
                 {
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Resource.MessageCategory_Help, Resource.MessageType_EnumerateFolders, soapException.Detail.Value, destinationFolder.ChannelFolderUrl);
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Resource.MessageCategory_Help, Resource.MessageType_EnumerateFolders, soapException.Detail != null ? soapException.Detail.InnerText : soapException.Message, destinationFolder.ChannelFolderUrl);
                 }
                 catch (Exception exception)
                 {
