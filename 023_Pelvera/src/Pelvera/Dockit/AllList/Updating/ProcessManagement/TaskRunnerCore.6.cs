@@ -531,7 +531,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             {
                 // For file protocol URLs, the SOAP detail text is used as a format string and the
                 // URL is inserted into it.
-                connectErrorMessage = soapEx.Detail.Value;
+                connectErrorMessage = soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message;
                 if (url.StartsWith(Constants.FileProtocol, StringComparison.InvariantCultureIgnoreCase))
                 {
                     connectErrorMessage = string.Format(connectErrorMessage, url);
