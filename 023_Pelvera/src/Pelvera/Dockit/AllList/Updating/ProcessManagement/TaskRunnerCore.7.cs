@@ -882,7 +882,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 {
                     // Soap faults are only written to the error log and the method returns
                     // normally, so callers can't tell that the enumeration failed.
-                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.ERRORCAPTION, "Error in enumerating items of destination. Soap Detail =  {0}, Destination :: {1}", soapException.Detail.Value, destinationFolder.Url);
+                    ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.ERRORCAPTION, "Error in enumerating items of destination. Soap Detail =  {0}, Destination :: {1}", soapException.Detail != null ? soapException.Detail.InnerText : soapException.Message, destinationFolder.Url);
                     //Ignoring the error as error could be due to connecting to diferent site.
                     //Ignoring the error will prevent - getting added to console output.
                 }
