@@ -290,7 +290,7 @@ namespace nxZDiZ
             {
                 // A SOAP fault reports its detail text rather than its message. Either way, the
                 // method returns null with errormessage set.
-                errormessage = soapEx.Detail.Value;
+                errormessage = soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message;
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.ans(), b.y.ή(), fileName, errormessage, soapEx.Message);
             }
             catch (System.Exception e)
