@@ -242,7 +242,7 @@ namespace nxZDiZ
             {
                 // SOAP faults carry the server message in Detail, which is more specific than the
                 // exception message.
-                xmw2z = exSoap.Detail.Value;
+                xmw2z = exSoap.Detail != null ? exSoap.Detail.InnerText : exSoap.Message;
                 nxZDiZ.__na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
                     u.acv(),
                     u.ҝ(),
