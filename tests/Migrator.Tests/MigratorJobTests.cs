@@ -57,6 +57,36 @@ namespace Migrator.Tests
             Assert.Equal("http://127.0.0.1:8080/sites/b/Tasks", items.ContentTable.Rows[1][ExportTable.DestinationPath]);
         }
 
+        // Job 5 from a workbook: the run counts the batch sheet's rows and reads it a row a page (TaskRunnerCore's
+        // ExportItems.ReadPage, then Rows[0]): each row once and in order, the first included.
+        [Fact]
+        public void BatchWorkbookGivesEachRowOncePageByPage()
+        {
+            string batchFile = Path.Combine(folder, "batch.xlsx");
+            DataTable sheet = new DataTable();
+            sheet.Columns.Add("A");
+            sheet.Columns.Add("B");
+            sheet.Rows.Add(ExportTable.SourcePath, ExportTable.DestinationPath);
+            foreach (string list in new[] { "Docs", "Tasks", "Links" })
+                sheet.Rows.Add("http://127.0.0.1:8080/sites/a/" + list, "http://127.0.0.1:8080/sites/b/" + list);
+            Pelvera.Windows.Application.Data.OpenXmlManager.Write(batchFile, "Lists", sheet);
+            TaskSettings settings = new TaskSettings();
+            settings.TaskType = br.td();
+            settings.BatchOptions.BatchFileName = batchFile;
+            settings.BatchOptions.BatchSheetName = "Lists";
+            settings.Paginate = true;
+            ExportItemsDataFile items = settings.ExportItems;
+
+            var read = new System.Collections.Generic.List<object>();
+            for (int row = 0; row < items.GetTotalRowCount(); row++)
+            {
+                items.ReadPage(row);
+                read.Add(items.ContentTable.Rows[0][ExportTable.DestinationPath]);
+            }
+
+            Assert.Equal(new object[] { "http://127.0.0.1:8080/sites/b/Docs", "http://127.0.0.1:8080/sites/b/Tasks", "http://127.0.0.1:8080/sites/b/Links" }, read);
+        }
+
         // Every run begins by loading its task by name, as the task monitor (042) does: what the wizard saved comes back.
         [Fact]
         public void SavedTaskIsLoadedBackByNameForItsRun()
