@@ -1,7 +1,12 @@
 using System;
+using System.Globalization;
 using System.IO;
+using System.Reflection;
+using System.Runtime.Serialization;
+using System.Threading;
 using DocumentFormat.OpenXml.Packaging;
 using DocumentFormat.OpenXml.Wordprocessing;
+using Microsoft.SharePoint.Client;
 using Pelvera.DocKIT.Controls;
 using Pelvera.Dockit.Importing.Model;
 using Pelvera.Dockit.Importing.ProcessManagement;
@@ -57,6 +62,96 @@ namespace Importer.Tests
 
             Assert.Equal("Invoice", _site.FieldOf(ImporterSite.LibraryUrl + "/report.docx", "DocType"));
             Assert.Equal("Annual report", _site.FieldOf(ImporterSite.LibraryUrl + "/report.docx", "DocTitle"));
+        }
+
+        /// <summary>
+        /// A folder whose modified-by user the task gives no value for takes the modified-by alternate user that the
+        /// task names, while the created-by alternate is SharePoint's default (TaskRunner.4, folder modified-by).
+        /// </summary>
+        [Fact]
+        public void FolderModifiedByTakesItsOwnAlternateUser()
+        {
+            const BindingFlags flags = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;
+            TaskRunner runner = _site.Runner("Folders", TaskTypeValue.ContentImport);
+            MappingSettings mapping = new MappingSettings();
+            mapping.MetadataSettings.ImportFolderModifiedBy = true;
+            mapping.MetadataSettings.FolderModifiedByOptions = SystemUserUpdateOptions.None;
+            mapping.MetadataSettings.AlternateFolderCreatedByType = AlternatevlaueType.SharePointDefault;
+            mapping.MetadataSettings.AlternateFolderModifiedByType = AlternatevlaueType.Specified;
+            mapping.MetadataSettings.AlternateFolderModifiedBy = "TEST\\admin";
+            typeof(TaskRunner).GetField("_mappingSettings", flags).SetValue(runner, mapping);
+            // System users are written through the metadata service; here it has answered that it can write them.
+            FieldInfo updaterField = typeof(TaskRunner).GetField("_x64updater", flags);
+            object updater = FormatterServices.GetUninitializedObject(updaterField.FieldType);
+            updaterField.FieldType.GetField("_verified", flags).SetValue(updater, true);
+            updaterField.SetValue(runner, updater);
+            var list = (Pelvera.SharePoint.Lists.List)typeof(TaskRunner).GetField("_list", flags).GetValue(runner);
+            string adminId;
+            using (var context = new ClientContext(_site.SiteUrl))
+            {
+                User admin = context.Web.EnsureUser("TEST\\admin");
+                context.Load(admin);
+                context.ExecuteQuery();
+                adminId = admin.Id.ToString();
+            }
+
+            var modifiedBy = (FieldValues)typeof(TaskRunner).GetMethod("AssignFolderModifiedBy", flags)
+                .Invoke(runner, new object[] { null, new Pelvera.SharePoint.Lists.RemoteFolder(list, ImporterSite.LibraryUrl), _site.Source });
+
+            Assert.Equal(adminId, modifiedBy.FieldValue);
+        }
+
+        /// <summary>
+        /// The days-between formula (gettimetostring) on a file's created date under a day-first culture: the date,
+        /// which the file's properties give as text of the current culture, is read in that culture (TaskRunner.25).
+        /// </summary>
+        [Fact]
+        public void DaysSinceTheFilesCreatedDateUnderADayFirstCulture()
+        {
+            DateTime created = new DateTime(2020, 5, 25).Add(DateTime.Now.TimeOfDay);
+            string report = Path.Combine(_site.Source, "dated.docx");
+            using (WordprocessingDocument document = WordprocessingDocument.Create(report, DocumentFormat.OpenXml.WordprocessingDocumentType.Document))
+            {
+                document.AddMainDocumentPart().Document = new Document(new Body());
+                document.PackageProperties.Created = created.ToUniversalTime();
+            }
+            TaskRunner runner = _site.Runner("Formula", TaskTypeValue.ContentImport);
+            runner.ErrorList = new System.Data.DataTable();
+            foreach (string column in new[] { "Field", "Position", "Remarks" })
+                runner.ErrorList.Columns.Add(column);
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("en-GB");
+            try
+            {
+                object[] arguments = { "gettimetostring", "Now" + Compat.EvaluateFormula_SplitRegx() + "DateCreated." + Compat.EvaluateFormula_Types_File(), null, report, null };
+                string days = (string)typeof(TaskRunner).GetMethod("SolveFormula", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(runner, arguments);
+
+                Assert.Equal((DateTime.Now.Date - created.Date).Days.ToString(), days);
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
+
+        /// <summary>
+        /// The days-between formula on a date of the item's metadata row, with no date format set for the task: the date
+        /// is read without a format, as the formula's main value is (TaskRunner.25).
+        /// </summary>
+        [Fact]
+        public void DaysSinceAMetadataDateWithNoDateFormat()
+        {
+            DateTime due = new DateTime(2020, 5, 25).Add(DateTime.Now.TimeOfDay);
+            TaskRunner runner = _site.Runner("Formula", TaskTypeValue.ContentImport);
+            runner.ErrorList = new System.Data.DataTable();
+            foreach (string column in new[] { "Field", "Position", "Remarks" })
+                runner.ErrorList.Columns.Add(column);
+            var metadata = new System.Collections.Generic.Dictionary<string, object> { { "Due", due.ToString(CultureInfo.InvariantCulture) } };
+
+            object[] arguments = { "gettimetostring", "Now" + Compat.EvaluateFormula_SplitRegx() + "Due." + Compat.EvaluateFormula_Types_MetaData(), metadata, "", null };
+            string days = (string)typeof(TaskRunner).GetMethod("SolveFormula", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(runner, arguments);
+
+            Assert.Equal((DateTime.Now.Date - due.Date).Days.ToString(), days);
         }
     }
 }

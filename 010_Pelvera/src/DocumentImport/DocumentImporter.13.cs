@@ -59,6 +59,7 @@ namespace DocumentImport
                     // last open attempt for the whole class, not only for this call.
                     if (!TryOpenOleFile(PathName, methodName, ref objOLEDoc))
                     {
+                        CloseDocumentProperties(objOLEDoc, string.Format(ResourceStrings.ReleasedOleDocDetails(), methodName, PathName));
                         OleDocumentOpened = TryOpenOleDocument(PathName, methodName, ref objOLEDoc);
                     }
                     else
@@ -279,6 +280,7 @@ namespace DocumentImport
 
                     if (!TryOpenOleFile(PathName, methodName, ref objOLEDoc))
                     {
+                        CloseDocumentProperties(objOLEDoc, string.Format(ResourceStrings.ReleasedOleDocDetails(), methodName, PathName));
                         OleDocumentOpened = TryOpenOleDocument(PathName, methodName, ref objOLEDoc);
                     }
                     else
@@ -956,10 +958,10 @@ namespace DocumentImport
                             FileSystemRights fsRights = (FileSystemRights)Enum.Parse(typeof(FileSystemRights), permissionName, true);
                             if (NTFSMappingFields.IncludeLowerPermissions())
                             {
-                                // Comparison uses the numeric enum value. With lower permissions
-                                // included, every configured right up to the account's value maps;
-                                // otherwise only an exact value match maps.
-                                if (fsRights.CompareTo(MaxAccesRights) <= 0)
+                                // With lower permissions included, every configured right whose
+                                // flags are all contained in the account's rights maps; otherwise
+                                // only an exact value match maps.
+                                if ((MaxAccesRights & fsRights) == fsRights)
                                 {
                                     TmpRightsList.AddRange(objMapSwith.Destination.Split(','));
                                 }

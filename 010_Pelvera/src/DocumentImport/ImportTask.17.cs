@@ -24,6 +24,7 @@ namespace DocumentImport
         {
             bool _status = true;
             bool _hasMapping = false;
+            bool _libraryOpened = false;
             int _rowIndex = 0;
             string _fileName = string.Empty;
             string _location = string.Empty;
@@ -53,12 +54,13 @@ namespace DocumentImport
 
                     // The condition treats a row as needing a new connection when the task type
                     // starts with the skipped prefix, when no library is open yet, when the
-                    // location lies outside the last library URL, or when it is a sibling at the
-                    // same path depth as that URL (same count of '/' but a different length). Any
-                    // other location beneath the current library reuses the open connection and
-                    // library.
+                    // location lies outside the last library URL (a location that shares its
+                    // prefix without a following '/' counts as outside), or when it is a sibling at
+                    // the same path depth as that URL (same count of '/' but a different length).
+                    // Any other location beneath the current library reuses the open connection
+                    // and library.
                     if (TaskType.StartsWith(Messages.SkippedTaskPrefix()) || ResultStream == null
-                        || !_location.StartsWith(ExportFormat, StringComparison.InvariantCultureIgnoreCase)
+                        || !(_location + "/").StartsWith(ExportFormat.TrimEnd('/') + "/", StringComparison.InvariantCultureIgnoreCase)
                         || (_location.StartsWith(ExportFormat, StringComparison.InvariantCultureIgnoreCase)
                             && ExportFormat.Length != _location.Length
                             && _location.Where(slash => slash == '/').Count() == ExportFormat.Where(slash => slash == '/').Count()))
@@ -175,6 +177,7 @@ namespace DocumentImport
                             createdFolders = new List<string>();
                             createdFiles = new List<string>();
                             ResultStream = currentSite.GetLibrary(_location);
+                            _libraryOpened = true;
                         }
                     }
                     // Reached only when no exception is thrown; an exception leaves the busy flag
@@ -184,6 +187,7 @@ namespace DocumentImport
                 catch (System.Exception contentAndMetadataProcessException)
                 {
                     _exceptionMessage = contentAndMetadataProcessException.Message;
+                    ResultStream = null;
                     ErrorLog.ActiveErrorLogWriter.WriteToLog(Messages.ApplicationName(), Messages.ImportItemLogCategory(), Messages.ImportItemErrorMessage(), _location, contentAndMetadataProcessException.Message);
                 }
 
@@ -214,9 +218,10 @@ namespace DocumentImport
                 }
                 else
                 {
-                    // Column reading and handler setup run once per library URL; later rows in the
-                    // same library reuse the cached SiteHandler.
-                    if (!TableDefinitions.ContainsKey(ResultStream.GetLibraryUrl()))
+                    // A library object is set up whenever it is opened. Column reading and handler
+                    // setup run once per library URL; later rows in the same library reuse the
+                    // cached SiteHandler.
+                    if (_libraryOpened || !TableDefinitions.ContainsKey(ResultStream.GetLibraryUrl()))
                     {
                         ResultStream.SetCredentialName(PasswordText);
                         ResultStream.SetCredentialSecret(ConnectionString);
@@ -235,6 +240,9 @@ namespace DocumentImport
                         {
                             ResultStream.SetIsRootLibrary(false);
                         }
+                    }
+                    if (!TableDefinitions.ContainsKey(ResultStream.GetLibraryUrl()))
+                    {
                         libraryColumns = ReadLibraryColumns();
                         SiteHandler _siteHandler = new SiteHandler(ResultStream, ColumnList, ImportSettings.ImportOptions, fieldMappings, "", "");
                         TableDefinitions.Add(ResultStream.GetLibraryUrl(), _siteHandler);

@@ -604,8 +604,7 @@ namespace EvriBex
                             dq = saveDirectory;
                             Lrplb();
                             // With exactly one item rule, ExportIfRuleSatisfied is forced on in
-                            // the shared settings. The change persists into later calls and into
-                            // the folder block below.
+                            // the shared settings. The change persists into later calls.
                             if (hc.ItemMetadataRules.Count == 1)
                             {
                                 hc.ItemRuleSettings.ExportIfRuleSatisfied = true;
@@ -709,7 +708,7 @@ namespace EvriBex
                             {
                                 // SoapException is caught separately so the log gets its Detail
                                 // text and not just the generic message.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.Value, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             catch (Exception exc)
                             {
@@ -744,9 +743,9 @@ namespace EvriBex
                         E1WXf = tempList;
                         dq = saveDirectory;
                         Lrplb();
-                        if (hc.ItemMetadataRules.Count == 1)
+                        if (hc.FolderMetadataRules.Count == 1)
                         {
-                            hc.ItemRuleSettings.ExportIfRuleSatisfied = true;
+                            hc.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         }
                         if (hc.FolderRuleSettings.ApplyExportCondition && hc.FolderMetadataRules.Count > 0
                             && hc.FolderRuleSettings.ExportIfRuleSatisfied)
@@ -782,7 +781,7 @@ namespace EvriBex
                         }
                         catch (System.Web.Services.Protocols.SoapException e)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.Value, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         catch (Exception exc)
                         {

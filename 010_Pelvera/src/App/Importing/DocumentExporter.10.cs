@@ -62,8 +62,8 @@ namespace App.Importing
                 oList = oListItem.ParentList;
                 spContext.Load(oListItem);
                 // Versioning is turned off so that permission changes do not create new versions.
-                // ApplyRoleAssignments restores it, but only when at least one user gets bindings.
-                // Otherwise versioning stays off after this method.
+                // ApplyRoleAssignments restores it when at least one user gets bindings.
+                // Otherwise it is restored after the mapping loop.
                 oList.EnableVersioning = false;
                 oList.Update();
                 spContext.ExecuteQuery();
@@ -119,12 +119,12 @@ namespace App.Importing
                                         if (m_predefinedMappingExistingPermission)
                                         {
                                             // With existing-permission mapping on, every mapping
-                                            // whose rights value is at or below the source rights
+                                            // whose rights flags are all held by the source rights
                                             // applies. For example, a source of FullControl also
                                             // collects the Read and Modify mappings. Otherwise
                                             // only an exact match counts. The comparison is
-                                            // numeric on the flag values.
-                                            if (source >= rights2)
+                                            // on the flags, not on their numeric values.
+                                            if ((source & rights2) == rights2)
                                                 MappedRoleBindingTypes.AddRange(permissions.Destination.Split(','));
                                         }
                                         else if (source == rights2)
@@ -140,8 +140,9 @@ namespace App.Importing
                                 if (MappedRoleBindingTypes.Count > 0)
                                 {
                                     // Distinct stops a role that comes from several mappings from
-                                    // being bound twice.
-                                    foreach (string item in MappedRoleBindingTypes.Distinct().ToList())
+                                    // being bound twice. Names are trimmed because Split(',') keeps
+                                    // spaces.
+                                    foreach (string item in MappedRoleBindingTypes.Select(r => r.Trim()).Distinct().ToList())
                                     {
                                         RoleDefinition oRoleDefinition = null;
                                         if (SharePointWeb.TryGetRoleDefinition(item, ref oRoleDefinition))
@@ -182,6 +183,13 @@ namespace App.Importing
                 if (CollectionUserRoles.Count > 0)
                 {
                     ApplyRoleAssignments(SharePointWeb, oListItem, CollectionUserRoles, isGetFileByURL, ref _error);
+                }
+                else
+                {
+                    oList.EnableVersioning = objDestinationLibrary.IsVersioningEnabled();
+                    oList.EnableMinorVersions = objDestinationLibrary.IsMinorVersionsEnabled();
+                    oList.Update();
+                    spContext.ExecuteQuery();
                 }
 
             }
@@ -322,6 +330,13 @@ namespace App.Importing
                 {
                     ApplyRoleAssignments(SharePointWeb, oListItem, CollectionUserRoles, true, ref error);
                 }
+                else
+                {
+                    oList.EnableVersioning = objDestinationLibrary.IsVersioningEnabled();
+                    oList.EnableMinorVersions = objDestinationLibrary.IsMinorVersionsEnabled();
+                    oList.Update();
+                    spContext.ExecuteQuery();
+                }
 
             }
             catch (Exception exc)
@@ -333,9 +348,8 @@ namespace App.Importing
 
         }
         /// <summary>
-        /// Site, List and Folder levels break inheritance on one object but add the assignments to
-        /// objListItem. Only the Item level writes the bindings to the object whose inheritance it
-        /// broke.
+        /// Each level breaks inheritance on its object (web, list, folder item or item) and adds the
+        /// assignments to that object.
         /// </summary>
         private void ApplyRoleAssignments(ListTarget SharepointSite, ListItem objListItem, Dictionary<Principal, RoleDefinitionBindingCollection> CollectionUserRoles, bool isGetFileByURl, ref string _error)
         {
@@ -364,7 +378,7 @@ namespace App.Importing
                         objListItem.ParentList.ParentWeb.BreakRoleInheritance(false, false);
                         foreach (var item in CollectionUserRoles)
                         {
-                            objListItem.RoleAssignments.Add(item.Key, item.Value);
+                            objListItem.ParentList.ParentWeb.RoleAssignments.Add(item.Key, item.Value);
                         }
                         objListItem.ParentList.ParentWeb.Update();
                         break;
@@ -373,7 +387,7 @@ namespace App.Importing
                         objListItem.ParentList.BreakRoleInheritance(false, false);
                         foreach (var item in CollectionUserRoles)
                         {
-                            objListItem.RoleAssignments.Add(item.Key, item.Value);
+                            objListItem.ParentList.RoleAssignments.Add(item.Key, item.Value);
                         }
                         objListItem.ParentList.Update();
                         break;
@@ -605,6 +619,7 @@ namespace App.Importing
                     try
                     {
                         GroupCollection GroupCollection = ParentSite.RootWeb.SiteGroups;
+                        spSiteContext.Load(oPrinciple);
                         spSiteContext.Load(GroupCollection);
                         spSiteContext.ExecuteQuery();
                         foreach (Group item in GroupCollection)

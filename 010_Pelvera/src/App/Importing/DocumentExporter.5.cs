@@ -213,11 +213,10 @@ namespace App.Importing
                                     try
                                     {
                                         identity.GetLastModified().ToString();
-                                        // The timestamp is round-tripped through its string form
-                                        // and then read as UTC. AssumeUniversal together with
-                                        // AdjustToUniversal keeps the result in UTC, with no local
-                                        // offset applied.
-                                        if (!DateTime.TryParse(file.GetTimeLastModified().ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out modifiedDate))
+                                        // The timestamp is round-tripped through its invariant
+                                        // round-trip string form, which keeps any offset, and is
+                                        // then adjusted to UTC. A value with no offset is read as UTC.
+                                        if (!DateTime.TryParse(file.GetTimeLastModified().ToString("o", CultureInfo.InvariantCulture), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out modifiedDate))
                                         {
                                             // A parse failure is only logged here. No message is
                                             // set, so no fallback is tried, and modifiedDate is
@@ -445,7 +444,7 @@ namespace App.Importing
                             // resolved.
                             if (userId == ImportMessages.UnknownUser() || userId == ImportMessages.UnknownGroup())
                             {
-                                // The check uses the shared created-by alternate type.
+                                // The check uses the created-by alternate type.
                                 if (this._settingProfile.MetadataSettings.AlternateFileCreatedByType == AlternatevlaueType.Constant)
                                 {
                                     message = ImportMessages.SetDefaultData() + Path + ImportMessages.SetDefaultCreatedByEnd();
@@ -643,9 +642,9 @@ namespace App.Importing
 
                             if (userId == ImportMessages.UnknownUser() || userId == ImportMessages.UnknownGroup())
                             {
-                                // This reads the created-by alternate type, not a modified-by one,
-                                // so both columns share one setting for the choice of fallback.
-                                if (this._settingProfile.MetadataSettings.AlternateFileCreatedByType == AlternatevlaueType.Constant)
+                                // The modified-by alternate type chooses the fallback, as the
+                                // created-by alternate type does for the created-by column.
+                                if (this._settingProfile.MetadataSettings.AlternateFileModifiedByType == AlternatevlaueType.Constant)
                                 {
                                     message = ImportMessages.SetDefaultData() + Path + ImportMessages.SetDefaultModifiedByEnd();
                                     isDefaultApplied = true;

@@ -127,10 +127,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                     if (ofolder.imported)
                     {
-                        // The created time is parsed with the invariant culture, while the
-                        // modified time above uses the current culture, so both stored values must
-                        // match those formats.
-                        if (!DateTime.TryParse(ofolder.sourceCreatedTime.ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out lCreatedTime))
+                        // Like the modified time above, the created time is parsed with the
+                        // current culture its text is written in.
+                        if (!DateTime.TryParse(ofolder.sourceCreatedTime.ToString(), CultureInfo.CurrentCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out lCreatedTime))
                         {
                             lCreatedTime = DateTime.UtcNow;
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(_EventIdentifier, _MessageCategory, _MessageInvalidImportedDateCreated, ofolder.destinationItemPath);
@@ -321,9 +320,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             DataRow lruleRow = ruleRow;
             string lstrActions = string.Empty;
 
-            // This keeps only the text after the last dot, so "C:\docs\a.txt" yields "txt", and a
-            // source without a dot yields an empty string.
-            string lFileOrFolderName = FilePropertySource.Contains(_txt_Dot) ? FilePropertySource.Substring(FilePropertySource.LastIndexOf(_txt_Dot) + 1) : string.Empty;
+            // Properties are read for the full source path.
+            string lFileOrFolderName = FilePropertySource;
 
             try
             {
@@ -388,8 +386,8 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             DataRow lruleRow = ruleRow;
             string lstrActions = string.Empty;
             string lstrPropertyValue = string.Empty;
-            // The same last-dot text rule as the basic properties applies here.
-            string lFileOrFolderName = FilePropertySource.Contains(_txt_Dot) ? FilePropertySource.Substring(FilePropertySource.LastIndexOf(_txt_Dot) + 1) : string.Empty;
+            // As for the basic properties, the full source path is used here.
+            string lFileOrFolderName = FilePropertySource;
             string lstrAction = string.Empty;
 
             if (lruleRow != null)
@@ -484,15 +482,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._proSubject, out lstrPropertyValue, out lstrAction);
-                    bitRate = 0;
-                    int.TryParse(lstrPropertyValue, out bitRate);
-                    lruleRow[_str_Subject] = bitRate;
+                    lruleRow[_str_Subject] = lstrPropertyValue;
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._proTitle, out lstrPropertyValue, out lstrAction);
-                    bitRate = 0;
-                    int.TryParse(lstrPropertyValue, out bitRate);
-                    lruleRow[_str_Title] = bitRate;
+                    lruleRow[_str_Title] = lstrPropertyValue;
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._str_Width, out lstrPropertyValue, out lstrAction);
@@ -506,9 +500,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._proComment, out lstrPropertyValue, out lstrAction);
-                    bitRate = 0;
-                    int.TryParse(lstrPropertyValue, out bitRate);
-                    lruleRow[_str_Comment] = bitRate;
+                    lruleRow[_str_Comment] = lstrPropertyValue;
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._str_CommentText, out lstrPropertyValue, out lstrAction);
@@ -518,9 +510,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._proDescriptionAuthor, out lstrPropertyValue, out lstrAction);
-                    bitRate = 0;
-                    int.TryParse(lstrPropertyValue, out bitRate);
-                    lruleRow[_str_PropertyAuthor] = bitRate;
+                    lruleRow[_str_PropertyAuthor] = lstrPropertyValue;
                     AppendActionString(lstrActions, lstrAction);
 
                     RetriveFilePropertyFor(lFileOrFolderName, SystemProperty._dateAcquired, out lstrPropertyValue, out lstrAction);

@@ -539,14 +539,14 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                         case "getmonth":
                             // The argument is uppercased and then compared case-insensitively
-                            // against the three allowed formats. The uppercased text is the one
-                            // passed to ToString.
+                            // against the three allowed formats. The uppercased text is passed to
+                            // ToString, except for the year format, which is passed in lower case.
                             string _month = expressionList[1].Trim().TrimStart(trimCharater).TrimEnd(trimCharater).ToUpper();
                             if (string.Equals(_month, Compat.DateTime.MonthFormat(), StringComparison.InvariantCultureIgnoreCase) ||
                              string.Equals(_month, Compat.DateTime.MonthSPFormat(), StringComparison.InvariantCultureIgnoreCase) ||
                              string.Equals(_month, Compat.DateTime.YearFormat(), StringComparison.InvariantCultureIgnoreCase))
                             {
-                                newValue = _sourceDate.ToString(_month);
+                                newValue = _sourceDate.ToString(string.Equals(_month, Compat.DateTime.YearFormat(), StringComparison.InvariantCultureIgnoreCase) ? _month.ToLower() : _month);
                             }
                             else
                             {
@@ -616,17 +616,17 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                                         if (_searchDate.Contains(Compat.EvaluateFormula_Types_File()))
                                         {
                                             _searchDate = ValueFromSource(_searchDate.Substring(0, _searchDate.LastIndexOf('.')), Compat.EvaluateFormula_Types_Default(), null, filepath);
-                                            // Unlike the source date above, these values are
-                                            // parsed with the invariant culture.
-                                            _latedDate = DateTime.Parse(_searchDate, CultureInfo.InvariantCulture);
+                                            // As for the source date above, file values are
+                                            // parsed with the current culture they are written in.
+                                            _latedDate = DateTime.Parse(_searchDate, CultureInfo.CurrentCulture);
                                         }
                                         else if (_searchDate.Contains(Compat.EvaluateFormula_Types_MetaData()))
                                         {
                                             _searchDate = ValueFromSource(_searchDate.Substring(0, _searchDate.LastIndexOf('.')), Compat.EvaluateFormula_SourceType_MetaData(), _metadata, filepath);
-                                            // An _sDateformat that is empty (for example, with no
-                                            // task settings) is passed to ParseExact, which then
-                                            // throws and is reported below.
-                                            if (string.Equals(_sDateformat, Compat.DateTime.STSdd_MM_yyyy_Format(), StringComparison.InvariantCultureIgnoreCase))
+                                            // _sDateformat is set only for the day functions, so
+                                            // it is empty here and the value gets the loose parse,
+                                            // as the main value does with no format.
+                                            if (string.IsNullOrEmpty(_sDateformat) || string.Equals(_sDateformat, Compat.DateTime.STSdd_MM_yyyy_Format(), StringComparison.InvariantCultureIgnoreCase))
                                             {
                                                 _latedDate = DateTime.Parse(_searchDate, CultureInfo.InvariantCulture);
                                             }

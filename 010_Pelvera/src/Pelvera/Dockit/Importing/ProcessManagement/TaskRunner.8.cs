@@ -868,6 +868,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// </summary>
         private void GetNTFSPermissionsAndAssign(RemoteObjectDetails remoteObject, string sourcepath, List<MappingUsers> usersList, ref string errorMessage)
         {
+            Microsoft.SharePoint.Client.List versionedList = null;
             try
             {
                 bool isNewFile = false;
@@ -915,6 +916,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                 spList.Update();
 
                 clientContext.ExecuteQuery();
+                versionedList = spList;
 
                 // When no permission mappings exist, no levels can match, so no user is added to
                 // dicRoles and nothing is assigned.
@@ -986,15 +988,15 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                                     if (_isMapDependents)
                                     {
-                                        // With dependents on, every mapping whose numeric flag
-                                        // value is at or below the effective rights is granted, so
+                                        // With dependents on, every mapping whose flags are all
+                                        // contained in the effective rights is granted, so
                                         // higher rights also pick up lower levels. This compares
-                                        // enum values as numbers, not as subsets of flags. With
+                                        // enum values as subsets of flags, not as numbers. With
                                         // dependents off, only an exact match counts.
-                                        if (effectiveRights >= srcPermissionValue)
+                                        if ((effectiveRights & srcPermissionValue) == srcPermissionValue)
                                         {
                                             // One NTFS right can map to several SharePoint levels,
-                                            // separated by commas. The pieces are not trimmed.
+                                            // separated by commas.
                                             destPermissionValue.AddRange(destinationPermissions.Destination.Split(','));
                                         }
                                     }
@@ -1014,9 +1016,9 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
                             if (destPermissionValue.Count > 0)
                             {
-                                // Duplicate level names from overlapping mappings are added only
-                                // once.
-                                foreach (string roleDef in destPermissionValue.Distinct().ToList())
+                                // Level names are trimmed, and duplicates from overlapping
+                                // mappings are added only once.
+                                foreach (string roleDef in destPermissionValue.Select(r => r.Trim()).Distinct().ToList())
                                 {
                                     Microsoft.SharePoint.Client.RoleDefinition roleDefinition = null;
 
@@ -1057,6 +1059,11 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             catch (Exception ex)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Resources.LogFolderName, Resources.NTFSAsVersionErrorMessage, ex.Message);
+            }
+            finally
+            {
+                // Versioning is restored from the list settings even when no user got a level.
+                RestoreVersioning(versionedList, Resources.LogFolderName, Resources.NTFSAsVersionErrorMessage);
             }
         }
 

@@ -776,6 +776,7 @@ Public Class AdvancedSearch
                     allRules.Add(AddFilterForSharePoint(pc.locgicalOpertor, pc.propertyInfo, pc.value, pc.operatorName, index))
                     index += 1
                 Next
+                allRules.RemoveAll(Function(item) item Is Nothing)
                 If allRules.Count > 0 Then
                     searchRulesSettings.Rules.Clear()
                     For Each _rule As RuleInfo In allRules
@@ -796,7 +797,7 @@ Public Class AdvancedSearch
             If Not String.IsNullOrEmpty(searchRulesSettings.Scope) Then
                 If CheckScopeExists(scopes, errorMessage, searchRulesSettings.Scope, String.Empty) Then
                     'Built scope query.
-                    _query.Append(" And (" & StringFormat.DoubleQuotes("Scope") & " = " & StringFormat.Quotes(searchRulesSettings.Scope) & ")")
+                    _query.Append(IIf(_query.Length > 0, " And (", "(") & StringFormat.DoubleQuotes("Scope") & " = " & StringFormat.Quotes(searchRulesSettings.Scope) & ")")
                 End If
             End If
         Catch ex As Exception
@@ -939,7 +940,7 @@ Public Class AdvancedSearch
                 If Not String.IsNullOrEmpty(queryText.ToString()) Then
                     queryText.AppendFormat(" AND NOT({0})", searchRulesSettings.NoneOfTheseWords)
                 Else
-                    queryText.Append(searchRulesSettings.NoneOfTheseWords)
+                    queryText.AppendFormat("NOT({0})", searchRulesSettings.NoneOfTheseWords)
                 End If
             End If
             ' WebUrl is set only on the REST path before this call. The path restriction is
@@ -955,6 +956,7 @@ Public Class AdvancedSearch
                     tempRules.Add(AddFilterForSharePoint2013(pc.locgicalOpertor, pc.propertyInfo, pc.value, pc.operatorName, index))
                     index += 1
                 Next
+                tempRules.RemoveAll(Function(item) item Is Nothing)
                 If tempRules.Count > 0 Then
                     searchRulesSettings.Rules.Clear()
                     For Each _rule As RuleInfo In tempRules
@@ -1091,7 +1093,7 @@ Public Class AdvancedSearch
                     Case "Contains"
                         _refinerQuery = String.Format("{0}{1}:{2*}", strAndOr, propertyInfo.PropertyInternalName, value)
                     Case "!=", "Dose not contain"
-                        _refinerQuery = String.Format("{0}{1}:NOT{2}", strAndOr, propertyInfo.PropertyInternalName, value)
+                        _refinerQuery = String.Format("{0}{1}:NOT({2})", strAndOr, propertyInfo.PropertyInternalName, value)
                 End Select
                 _displayQuery = String.Format("{0}[{1}] {2} {3}", strAndOr, propertyInfo.PropertyDisplayName, operatorValue, StringFormat.Quotes(value))
             End If
