@@ -45,9 +45,9 @@ namespace ListExport
 
 
         /// <summary>
-        /// Suffix for a replacement table name in append mode. It starts at 2 and goes up by one
-        /// each time the existing table's columns do not match, so every later mismatch gets a new
-        /// table name.
+        /// Suffix for a replacement table name in append mode. It starts at 2 and goes up each
+        /// time the existing table's columns do not match, skipping names already in the database,
+        /// so every later mismatch gets a new table name.
         /// </summary>
         public int uniqueNameCounter = 2;
 
@@ -164,8 +164,10 @@ namespace ListExport
                         }
                         catch (Exception ex)
                         {
-                            // A failed overwrite only logs the error. It leaves result false and
-                            // does not set OperationResult or the remark.
+                            // A failed overwrite logs the error, leaves result false and sets
+                            // OperationResult and the remark.
+                            OperationResult = false;
+                            TrackingInfo.MetadataRemarks = ex.Message;
                             Diagnostics.LogProvider.GetInstance().WriteToLog(StringTable.LogSourceName(), StringTable.OverwriteLogName(), ex.Message);
 
                         }
@@ -267,8 +269,12 @@ namespace ListExport
                 {
                     if (ColumnsMatchQuery() == false)
                     {
-                        tableName = StringTable.TableNamePrefix() + uniqueNameCounter;
-                        uniqueNameCounter++;
+                        do
+                        {
+                            tableName = StringTable.TableNamePrefix() + uniqueNameCounter;
+                            uniqueNameCounter++;
+                        }
+                        while (TableExists());
                     }
                     else
                         TblExists = true;
