@@ -119,8 +119,8 @@ namespace ListExport
                 }
 
                 // A Break from ExportListEntries (evaluation limit or cancellation) stops this
-                // node before its subfolders and returns to the parent. The parent loop ignores
-                // it, so the sibling nodes still run.
+                // node before its subfolders and returns to the parent. The parent loop checks fe
+                // afterwards, so the sibling nodes stop as well.
                 if (ExportListEntries(d, strrootfolder, ref strSPURL, ref strListname, strErrPath) == ListExporter.ProcessState.Break)
                     return;
 
@@ -131,6 +131,8 @@ namespace ListExport
                         // Each child gets a new batch/error path from FormatFileName. A child that
                         // throws is logged and does not stop its siblings.
                         ExportListNode(subfolder, strrootfolder, ref strSPURL, ref strListname, FormatFileName(strErrPath));
+                        if (fe == ExportResult.InCompleteByEvalLimit || fe == ExportResult.InCompleteByCancellation)
+                            return;
 
                     }
                     catch (Exception e)
@@ -171,6 +173,8 @@ namespace ListExport
                     try
                     {
                         ExportFolderNode(subfiles, strrootfolder, ref strSPURL, ref strListname, FormatFileName(strErrPath));
+                        if (fe == ExportResult.InCompleteByEvalLimit || fe == ExportResult.InCompleteByCancellation)
+                            return;
 
 
                     }
@@ -384,9 +388,8 @@ namespace ListExport
                         {
                             // The relative path drops the web URL plus one separator character;
                             // for a web URL of 20 characters, the substring starts at index 21.
-                            // This needs KSsPu to be longer than the web URL, otherwise Substring
-                            // throws and the outer catch only logs it.
-                            ExportWithViews(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            // When KSsPu is no longer than the web URL, the relative path is empty.
+                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
                         }
                         else
                         {
@@ -770,7 +773,7 @@ namespace ListExport
 
                         if (ShouldExportList(drDtpZ))
                         {
-                            ExportWithViews(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
