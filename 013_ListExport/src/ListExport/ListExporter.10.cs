@@ -295,12 +295,12 @@ namespace ListExport
                                     // The format enum value fills the extension slot of the path.
                                     // The existence check must use the same pattern that builds
                                     // the real path later.
-                                    string candidatePath = string.Format(ExportStrings.л(), ExportSettings.Metadata.MetadataFileExportPath, candidate, ExportSettings.Metadata.MetadataFileFormat);
+                                    string candidatePath = string.Format(ExportStrings.л(), ExportSettings.Metadata.MetadataFileExportPath, SanitizeFileName2(candidate), ExportSettings.Metadata.MetadataFileFormat);
                                     while (FileHelper.Exists(candidatePath))
                                     {
                                         sequenceno++;
                                         candidate = callbacks.FileName.Replace(ExportStrings.ά(), sequenceno.ToString());
-                                        candidatePath = string.Format(ExportStrings.л(), ExportSettings.Metadata.MetadataFileExportPath, candidate, ExportSettings.Metadata.MetadataFileFormat);
+                                        candidatePath = string.Format(ExportStrings.л(), ExportSettings.Metadata.MetadataFileExportPath, SanitizeFileName2(candidate), ExportSettings.Metadata.MetadataFileFormat);
                                     }
 
                                     callbacks.FileName = candidate;
