@@ -333,6 +333,7 @@ namespace ListExport
 											isItemFinished = true;
 											resultCode = -7;
 											resultMessage = Common.ExportStrings.PathTooLongMessage();
+											nothingExported = false;
 											lastResponse = Common.ExportStrings.FailedStatus();
 											Logging.ExportLogger.GetLogger().WriteToLog(Common.ExportStrings.InfoCategory(), Common.ExportStrings.VersionExportFailedFormat(), Common.ExportStrings.PathTooLongMessage());
 											// A version whose folder path is too long ends the
@@ -345,6 +346,9 @@ namespace ListExport
 									}
 									catch (System.Exception ex)
 									{
+										resultCode = -7;
+										resultMessage = ex.Message;
+										lastResponse = Common.ExportStrings.FailedStatus();
 										Logging.ExportLogger.GetLogger().WriteToLog(Common.ExportStrings.InfoCategory(), Common.ExportStrings.VersionExportFailedFormat(), ex.Message);
 									}
 									finally
@@ -461,6 +465,9 @@ namespace ListExport
 							}
 							catch (System.Exception ex)
 							{
+								resultCode = -7;
+								resultMessage = ex.Message;
+								lastResponse = Common.ExportStrings.FailedStatus();
 								Logging.ExportLogger.GetLogger().WriteToLog(Common.ExportStrings.InfoCategory(), Common.ExportStrings.LatestVersionExportFailedFormat(), ex.Message);
 							}
 						}
@@ -508,6 +515,7 @@ namespace ListExport
 					resultCode = -7;
 					resultMessage = ex.Message;
 					lastResponse = Common.ExportStrings.FailedStatus();
+					nothingExported = false;
 					Logging.ExportLogger.GetLogger().WriteToLog(Common.ExportStrings.InfoCategory(), Common.ExportStrings.ItemExportFailedFormat(), ex.Message);
 				}
 				finally
@@ -532,6 +540,7 @@ namespace ListExport
 				resultCode = -7;
 				resultMessage = ex.Message;
 				lastResponse = Common.ExportStrings.FailedStatus();
+				nothingExported = false;
 				Logging.ExportLogger.GetLogger().WriteToLog(Common.ExportStrings.InfoCategory(), Common.ExportStrings.ExportFailedFormat(), ex.Message);
 			}
 			finally
