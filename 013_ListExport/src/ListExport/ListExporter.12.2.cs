@@ -243,6 +243,10 @@ namespace ListExport
                     {
                         ExcelAccessStreamer.WriteCell(sVal);
                     }
+                    else
+                    {
+                        ExcelAccessStreamer.WriteCell(sVal);
+                    }
                 }
                 else if (columnType == StringTable.ReadStringAt5960Len12())
                 {
