@@ -535,7 +535,8 @@ namespace ListExport
 							if (FileHelper.Exists(text) && ExportSettings.FileOptions.FileMaskingOption)
 							{
 								string text2 = this.BuildAlternateFileName(job, text);
-								string text3 = attachment.GetName().Remove(attachment.GetName().LastIndexOf(ExportStrings.aoy()));
+								int separatorIndex = attachment.GetName().LastIndexOf(ExportStrings.aoy());
+								string text3 = separatorIndex >= 0 ? attachment.GetName().Remove(separatorIndex) : attachment.GetName();
 								string text4 = attachment.GetName().Replace(text3, "");
 								text = Path.Combine(exportPath, text2 + text4);
 							}
