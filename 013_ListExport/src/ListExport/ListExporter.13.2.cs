@@ -735,7 +735,7 @@ namespace ListExport
 
                         folderHandler.Prepare(this.owner, this.environment, this.view, this.viewName, this.contextPrefix);
                         
-                        exportHandler = new ListExporter.DelegatingExportListener(this.itemExporter);
+                        exportHandler = new ListExporter.DelegatingExportListener(folderHandler);
                     }
                     else
                     {
@@ -745,7 +745,7 @@ namespace ListExport
                         IListItemExportHandler fileHandler = new ListExporter.FolderExportHandler();
                         fileHandler.Prepare(this.owner, this.environment, this.view, this.viewName, itemPath);
                         
-                        exportHandler = new ListExporter.DelegatingExportListener(this.itemExporter);
+                        exportHandler = new ListExporter.DelegatingExportListener(fileHandler);
                     }
                 }
                 catch (Exception ex)
