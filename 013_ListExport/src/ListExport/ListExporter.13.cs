@@ -49,14 +49,16 @@ namespace ListExport
                     strFileName = strFileName.Replace(Constants.VAL_cb, this.ConvertEmailToLogin(queryResult.CreatedBy));
                     strFileName = strFileName.Replace(Constants.VAL_mb, this.ConvertEmailToLogin(queryResult.ModifiedBy));
                     // Indexing Fields throws if the key is absent or the value is null. The outer
-                    // catch then turns that into an empty name, even when the pattern does not use
-                    // this token.
-                    strFileName = strFileName.Replace(Constants.VAL_id, queryResult.Fields[Constants.NME_PKID].ToString());
+                    // catch then turns that into an empty name, so the field is read only when the
+                    // pattern uses this token.
+                    if (strFileName.Contains(Constants.VAL_id))
+                        strFileName = strFileName.Replace(Constants.VAL_id, queryResult.Fields[Constants.NME_PKID].ToString());
                     strFileName = strFileName.Replace(Constants.VAL_ctype, queryResult.ContentTypeId.ToString());
                     strFileName = strFileName.Replace(Constants.VAL_file, Path.GetFileNameWithoutExtension(fileName));
-                    // The same holds for the document ID field. An item without it makes the whole
-                    // method return the empty string.
-                    strFileName = strFileName.Replace(Constants.VAL_DocIDtype, queryResult.Fields[Constants.PROP_DocID].ToString());
+                    // The same holds for the document ID field. When the pattern uses this token,
+                    // an item without it makes the whole method return the empty string.
+                    if (strFileName.Contains(Constants.VAL_DocIDtype))
+                        strFileName = strFileName.Replace(Constants.VAL_DocIDtype, queryResult.Fields[Constants.PROP_DocID].ToString());
 
                     // Only the last segment of the item's parent directory is used. For example, a
                     // Url ending in "/Shared/Reports/a.docx" gives "Reports".
@@ -285,7 +287,7 @@ namespace ListExport
                             ExportLogger.GetLogger().WriteToLog(Constants.HDR_info, Constants.VAL_error, new object[] { ex.Message, callStack });
                         }
                     }
-                    else if (typeof(IFileVersion).Equals(docQueryResult.GetType()))
+                    else if (docQueryResult is IFileVersion)
                     {
                         attachment = (IFileVersion)docQueryResult;
                         isAttachment = true;
@@ -404,7 +406,7 @@ namespace ListExport
                                 // is stored back in the item's properties.
                                 if (ExportConfig.BaseType != 1 && ExportConfig.Site.Connection.ClientType > DownloadManagementSoapClientType.ClassicalStack)
                                 {
-                                    ItemNumber = reader.BaseStream.Length;
+                                    ItemNumber = ToRoundedKilobytes(reader.BaseStream.Length);
 
                                     if (dcResult != null)
                                     {
