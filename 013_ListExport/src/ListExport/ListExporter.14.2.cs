@@ -664,11 +664,12 @@ namespace ListExport
                         }
                         // The parent folder token is resolved from the original URL by taking the
                         // text after the last separator of its directory, e.g. a directory ending
-                        // in "/Docs" gives "Docs".
+                        // in "/Docs" gives "Docs". GetDirectoryName may normalize the separators
+                        // to the platform's, so that one is looked for too.
                         if (Tagname.Contains(StringTable.ReadText068()))
                         {
                             string parentFolderName = System.IO.Path.GetDirectoryName(sourceFileInstance.GetOriginalUrl());
-                            Tagname = Tagname.Replace(StringTable.ReadText068(), parentFolderName.Substring(parentFolderName.LastIndexOf(StringTable.ReadSeparator()) + 1));
+                            Tagname = Tagname.Replace(StringTable.ReadText068(), parentFolderName.Substring(Math.Max(parentFolderName.LastIndexOf(StringTable.ReadSeparator()), parentFolderName.LastIndexOf(System.IO.Path.DirectorySeparatorChar)) + 1));
                         }
                         if (Tagname.Contains(StringTable.ReadStringAt44562Len14()))
                         {
@@ -1079,7 +1080,7 @@ namespace ListExport
 
                             result = owner.WriteFile(
                                 filePath, sourceFileObject,
-                                this.createdDate, this.modifiedDate, filePart.GetStream());
+                                createdDate, modifiedDate, filePart.GetStream());
 
                             if (result)
                             {
@@ -1110,10 +1111,8 @@ namespace ListExport
                                     owner.DeleteOnFailure = false;
                                 }
                             }
-                            // The dates passed in are stored only after the write, so WriteFile
-                            // above receives the previous item's dates (or the constructor's
-                            // DateTime.Now for the first item), and Dispose stamps the package
-                            // with the last item's created date.
+                            // The dates passed in are stored after the write, so Dispose stamps
+                            // the package with the last item's created date.
                             this.createdDate = createdDate;
                             this.modifiedDate = modifiedDate;
                         }
