@@ -47,6 +47,10 @@ namespace ListExport
                     // stored back with settingsTable[internalFieldName] before the next field.
                     fieldSetting = default(ColumnEntry);
                     internalFieldName = field.d6vDpZ();
+                    if (!(settingsTable[internalFieldName] is ColumnEntry))
+                    {
+                        continue;
+                    }
                     fieldSetting = (ColumnEntry)settingsTable[internalFieldName];
                     // Cleared per field so a value from the previous column can never leak into
                     // this one.
@@ -232,6 +236,8 @@ namespace ListExport
             }
             catch (Exception ex)
             {
+                exceptionFields.AppendFormat(ExportStrings.ExceptionFieldsFormat, internalFieldName, ex.Message);
+
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.FieldValueLogCategory, ExportStrings.ExceptionFieldValue, ex.Message);
             }
             finally
@@ -250,7 +256,7 @@ namespace ListExport
 
         /// <summary>
         /// Writes one cell for a field, choosing the formatter by the column type. Any exception is
-        /// logged and the cell is skipped, which shifts later cells in that row.
+        /// logged and an empty cell is written in its place, so later cells keep their columns.
         /// </summary>
         private void WriteCellValue(ColumnEntry fieldSetting, __n9571a7e38acef1757c493517.FieldMapping field, ExportRequests.ListItem2 rawItem)
         {
@@ -355,19 +361,23 @@ namespace ListExport
                         double doubleValue = 0d;
                         int intValue = 0;
 
-                        // If the value parses as neither int nor double, no cell is written, and
-                        // later columns shift left.
+                        // If the value parses as neither int nor double, the raw text is written,
+                        // so later columns stay aligned.
                         if (int.TryParse(fieldSetting.pu.ToString(), out intValue))
                         {
                             intValue = intValue * 100;
 
                             metadataWriter.ButXn(String.Format(ExportStrings.PercentageFormat, intValue.ToString(ExportStrings.DefaultDecimalFormat2, culture)), false);
                         }
-                        else if (double.TryParse(fieldSetting.pu.ToString(), out doubleValue))
+                        else if (double.TryParse(fieldSetting.pu.ToString(), NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out doubleValue))
                         {
                             doubleValue = doubleValue * 100;
 
                             metadataWriter.ButXn(String.Format(ExportStrings.PercentageFormat, doubleValue.ToString(ExportStrings.DefaultDecimalFormat2, culture)), false);
+                        }
+                        else
+                        {
+                            metadataWriter.ButXn(fieldSetting.pu.ToString(), false);
                         }
                     }
                     else
@@ -387,9 +397,9 @@ namespace ListExport
 
                         int _pv = -1;
 
-                        // int.TryParse and double.TryParse here use the current thread culture,
+                        // int.TryParse and double.TryParse here use the invariant culture,
                         // not the list culture used for output.
-                        if (int.TryParse(fieldSetting.pu.ToString(), out _pv))
+                        if (int.TryParse(fieldSetting.pu.ToString(), NumberStyles.Integer, CultureInfo.InvariantCulture, out _pv))
                         {
                             // A decimals attribute of -1 or non-numeric text falls back to the
                             // default integer or auto-counted format.
@@ -402,7 +412,7 @@ namespace ListExport
                                 pv = _pv.ToString(ExportStrings.DefaultIntegerFormat2, culture);
                             }
                         }
-                        else if (double.TryParse(fieldSetting.pu.ToString(), out d_decimals))
+                        else if (double.TryParse(fieldSetting.pu.ToString(), NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out d_decimals))
                         {
                             if (int.TryParse(decimals.Trim(), out i_decimals) && i_decimals != -1)
                             {
@@ -518,6 +528,8 @@ namespace ListExport
             catch (Exception ex)
             {
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.MetadataLogCategory, ExportStrings.ExceptionStripping, ex.Message);
+
+                metadataWriter.ButXn(string.Empty, false);
             }
         }
 
@@ -714,7 +726,7 @@ namespace ListExport
 
                                     // Every mapped field writes exactly one cell, even if empty,
                                     // so columns stay aligned with the header. WriteCellValue
-                                    // failures break this.
+                                    // writes an empty cell when it fails.
                                     if (settingsTable.ContainsKey(field.d6vDpZ()))
                                     {
                                         ColumnEntry fieldSetting = (ColumnEntry)settingsTable[field.d6vDpZ()];
