@@ -75,11 +75,11 @@ namespace ListExport
 
                             // Lookup failure: records status -700, writes the item row, the
                             // summary row and the data set file, and then logs the object type and
-                            // the target. Nothing is exported afterwards unless drDtpZ or ppyWz
-                            // still holds an earlier value.
+                            // the target. Nothing is exported afterwards.
                             if (remoteListObject == null || objectType == RemoteObjectType.None)
                             {
                                 this.pv.drDtpZ = null;
+                                this.pv.ppyWz = null;
                                 this.pv.bWxRE = -700;
                                 this.pv.du = StringTable.ReadText029();
                                 this.pv.xmw2z = StringTable.ReadText030();
@@ -105,6 +105,7 @@ namespace ListExport
                                     }
 
                                     this.pv.ppyWz = (__n9571a7e38acef1757c493517.ListNode)remoteListObject;
+                                    this.pv.drDtpZ = null;
                                 }
                                 else
                                 {
