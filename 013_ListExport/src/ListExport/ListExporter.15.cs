@@ -900,7 +900,7 @@ namespace ListExport
                 }
             }
 
-            return true;
+            return false;
         }
         /// <summary>
         /// Same as LoadFileTable, but fills folderDataTable.
@@ -941,7 +941,7 @@ namespace ListExport
                 }
             }
 
-            return true;
+            return false;
 
         }
 
@@ -971,7 +971,7 @@ namespace ListExport
                     separator = a.ExportStrings.aee();
                 }
 
-                using (FileStream stream = new FileStream(filePath, FileMode.OpenOrCreate))
+                using (FileStream stream = new FileStream(filePath, FileMode.Create))
                 {
                     // Encoding.Unicode writes UTF-16 little-endian with a byte order mark.
                     using (StreamWriter writer = new StreamWriter(stream, System.Text.Encoding.Unicode))
