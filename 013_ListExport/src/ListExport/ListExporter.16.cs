@@ -85,16 +85,14 @@ namespace ListExport
                 // so UpsertRecord must have added the row first.
                 if (ItemStatusTable.Rows.Count > 0)
                 {
-                    // Only the item id is passed to Find, so this lookup succeeds only when the
-                    // table's primary key is that single column; under the three-part key used by
-                    // UpsertRecord, Find throws and the exception is logged and swallowed.
-                    row = ItemStatusTable.Rows.Find(new object[] { itemId });
-                    if (row != null)
+                    // Only the item id is known here, so every row of that item is matched on its
+                    // id column, whatever its view and category.
+                    foreach (DataRow match in ItemStatusTable.Rows.Cast<DataRow>().Where(r => Convert.ToString(r[ExportStrings.bec()]) == itemId).ToList())
                     {
-                        newRow = row;
+                        newRow = match;
                         newRow[ExportStrings.bea()] = versionNumber;
-                        ItemStatusTable.AcceptChanges();
                     }
+                    ItemStatusTable.AcceptChanges();
                 }
             }
             catch (Exception exp)
@@ -588,9 +586,9 @@ namespace ListExport
                         foreach (KeyValuePair<string, string> roleSpace in userRolesDictionary)
                         {
                             string typeName = string.Empty;
-                            // Contains is a substring test, so a name that is part of a longer one
-                            // also picks up that longer member's permissions.
-                            if (roleSpace.Key.Contains(permName))
+                            // Names are compared whole, so each member picks up only its own
+                            // permissions.
+                            if (roleSpace.Key == permName)
                             {
                                 if (roleSpace.Value == ExportStrings.bdd())
                                 {
