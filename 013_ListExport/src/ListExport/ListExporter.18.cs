@@ -802,10 +802,11 @@ namespace ListExport
 				this.ListRootUrl = listRootUrl;
 				this.CurrentTargetPath = folderPath;
 				this.ExportToFile();
-				// This checks the item rules, though the condition below uses the folder rules.
-				if (this.ExportSettings.ItemMetadataRules.Count == 1)
+				// A single folder rule forces export-if-satisfied, so that rule is applied as a
+				// condition.
+				if (this.ExportSettings.FolderMetadataRules.Count == 1)
 				{
-					this.ExportSettings.ItemRuleSettings.ExportIfRuleSatisfied = true;
+					this.ExportSettings.FolderRuleSettings.ExportIfRuleSatisfied = true;
 				}
 				if (this.ExportSettings.FolderRuleSettings.ApplyExportCondition && this.ExportSettings.FolderMetadataRules.Count > 0 && this.ExportSettings.FolderRuleSettings.ExportIfRuleSatisfied)
 				{
