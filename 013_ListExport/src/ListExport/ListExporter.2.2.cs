@@ -159,7 +159,7 @@ namespace ListExport
 										{
 											condition = string.Concat(new string[]
 											{
-												subRules.Relation,
+												relation,
 												StringTable.о(),
 												rule.SubRules.InternalName,
 												StringTable.ReadText1872(),
@@ -170,7 +170,7 @@ namespace ListExport
 										{
 											condition = string.Concat(new string[]
 											{
-												subRules.Relation,
+												relation,
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
@@ -181,7 +181,7 @@ namespace ListExport
 										{
 											condition = string.Concat(new string[]
 											{
-												subRules.Relation,
+												relation,
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
@@ -249,7 +249,7 @@ namespace ListExport
 										{
 											condition = string.Concat(new string[]
 											{
-												subRules.Relation,
+												relation,
 												StringTable.ReadText1922(),
 												subRules.InternalName,
 												StringTable.ReadText1892(),
@@ -260,18 +260,18 @@ namespace ListExport
 										{
 											DateTime parsedDate = DateTime.MinValue;
 											// A failed parse leaves DateTime.MinValue. Only the
-											// date part is used, formatted with the current
-											// culture's ToString.
+											// date part is used, formatted with the invariant
+											// culture.
 											DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate);
 											condition = string.Concat(new string[]
 											{
-												subRules.Relation,
+												relation,
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ReadText1972(),
-												parsedDate.Date.ToString(),
+												parsedDate.Date.ToString(CultureInfo.InvariantCulture),
 												StringTable.Ф()
 											});
 										}
@@ -279,7 +279,7 @@ namespace ListExport
 										{
 											condition = string.Concat(new string[]
 											{
-												subRules.Relation,
+												relation,
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1872(),
@@ -301,7 +301,7 @@ namespace ListExport
 											}
 											condition = string.Concat(new string[]
 											{
-												subRules.Relation,
+												relation,
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1872(),
@@ -314,7 +314,7 @@ namespace ListExport
 										{
 											condition = string.Concat(new string[]
 											{
-												subRules.Relation,
+												relation,
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1872(),
@@ -568,7 +568,7 @@ namespace ListExport
 												StringTable.ReadText1872(),
 												subRules.Operator,
 												StringTable.ReadText1972(),
-												parsedDate.Date.ToString(),
+												parsedDate.Date.ToString(CultureInfo.InvariantCulture),
 												StringTable.Ф()
 											});
 										}
@@ -614,7 +614,7 @@ namespace ListExport
 											string flagValue = this.NormalizeFlag(subRules.Value);
 											condition = string.Concat(new string[]
 											{
-												subRules.Relation,
+												relation,
 												StringTable.о(),
 												subRules.InternalName,
 												StringTable.ReadText1872(),
