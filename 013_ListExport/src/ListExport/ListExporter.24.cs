@@ -285,10 +285,9 @@ namespace ListExport
                             {
                                 DirectoryHelper.Create(fileDestination);
                             }
-                            // The dates passed here are the ones stored on the writer by the
-                            // previous call; the dates given to this call are stored only
-                            // afterwards, at the end of this branch.
-                            result = ExportContext.SaveFileContent(filePath, sourceFileObject, this.CreatedDate, this.ModifiedDate, null);
+                            // The dates passed here are the ones given to this call; they are
+                            // also stored on the writer at the end of this branch.
+                            result = ExportContext.SaveFileContent(filePath, sourceFileObject, createdDate, modifiedDate, null);
                             if (result)
                             {
                                 // Status code 1 is set only for a fresh export; an overwrite
