@@ -379,13 +379,13 @@ namespace ListExport
                                         // DateTime.MinValue, and the condition is built with that
                                         // date rather than being skipped. The value is read as UTC
                                         // in the invariant culture, and only the date part is
-                                        // kept. The DateTime is concatenated through its
-                                        // current-culture ToString.
+                                        // kept. The DateTime is written through its
+                                        // invariant-culture ToString.
                                         System.DateTime.TryParse(subRule.Value, CultureInfo.InvariantCulture,
                                             DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                             out dateValue);
                                         condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
-                                              ExportStrings.DateValuePrefix() + dateValue.Date + ExportStrings.DateValueSuffix();
+                                              ExportStrings.DateValuePrefix() + dateValue.Date.ToString(CultureInfo.InvariantCulture) + ExportStrings.DateValueSuffix();
                                     }
                                     else if (subRule.Type == ExportStrings.NumberType() || subRule.Type == ExportStrings.NumberType2())
                                     {
@@ -665,7 +665,7 @@ namespace ListExport
                                             DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                             out dateValue);
                                         condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
-                                               ExportStrings.DateValuePrefix() + dateValue.Date + ExportStrings.DateValueSuffix();
+                                               ExportStrings.DateValuePrefix() + dateValue.Date.ToString(CultureInfo.InvariantCulture) + ExportStrings.DateValueSuffix();
                                     }
                                     else if (subRule.Type == ExportStrings.NumberType() || subRule.Type == ExportStrings.NumberType2() || subRule.Type == ExportStrings.ExtraName())
                                     {
