@@ -313,9 +313,9 @@ namespace ListExport
                     }
                     if (!string.IsNullOrEmpty(this.ListTitle))
                     {
-                        // No closing string is appended after the title in this branch, unlike the
-                        // untitled branch just below and the item version.
-                        this.ItemAltFilter = this.ItemAltFilter.Replace(ExportStrings.ayi(), ExportStrings.brb() + lastRunTime + ExportStrings.brh() + this.ListTitle);
+                        // The closing string after the title is the same one the item version
+                        // appends after its title.
+                        this.ItemAltFilter = this.ItemAltFilter.Replace(ExportStrings.ayi(), ExportStrings.brb() + lastRunTime + ExportStrings.brh() + this.ListTitle + ExportStrings.age());
                     }
                     else
                     {
