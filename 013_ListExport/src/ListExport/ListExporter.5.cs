@@ -275,11 +275,11 @@ namespace ListExport
         {
             bool result = false;
             this.CaptureFolderContext(folderProperty);
-            // The pause flag for folders is df, not IsPaused as in the item and file paths, yet
-            // the code still clears IsPaused.
+            // The pause flag for folders is df, not IsPaused as in the item and file paths, so
+            // df is the flag cleared here.
             if (IsStarted && df)
             {
-                IsPaused = false;
+                df = false;
             }
             try
             {
@@ -862,9 +862,12 @@ namespace ListExport
                     + dtVal.ToString(ExportStrings.bps())
                     + ExportStrings.bpt();
                 CultureInfo CI = new CultureInfo(listitemProperties.xmaZdZ().__n1d5807abc8184973b577bed1(), false);
-                // The TryParse result is ignored, and on failure it sets dtVal to
-                // DateTime.MinValue instead of keeping the first parse.
-                DateTime.TryParse(strDateTime, CI, DateTimeStyles.AssumeUniversal, out dtVal);
+                // When the rebuilt text does not parse, dtVal keeps the first parse.
+                DateTime dtParsed;
+                if (DateTime.TryParse(strDateTime, CI, DateTimeStyles.AssumeUniversal, out dtParsed))
+                {
+                    dtVal = dtParsed;
+                }
             }
             catch (Exception ex)
             {
