@@ -36,7 +36,7 @@ namespace ListExport
                     // TryParse leaves vsd at DateTime.MinValue when parsing fails, and its return
                     // value is ignored, so a failed parse still produces rules and a filter dated
                     // 0001-01-01.
-                    DateTime.TryParse(ExportSettings.FileOptions.VersionStartDate.Date.ToString(),
+                    DateTime.TryParse(ExportSettings.FileOptions.VersionStartDate.Date.ToString(CultureInfo.InvariantCulture),
                         CultureInfo.InvariantCulture,
                         DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out vsd);
 
@@ -46,7 +46,7 @@ namespace ListExport
                         // Same pattern as the start date: a failed parse leaves ved at
                         // DateTime.MinValue, which makes the Leq bound earlier than any Modified
                         // value.
-                        DateTime.TryParse(ExportSettings.FileOptions.VersionEndDate.Date.ToString(),
+                        DateTime.TryParse(ExportSettings.FileOptions.VersionEndDate.Date.ToString(CultureInfo.InvariantCulture),
                             CultureInfo.InvariantCulture,
                             DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out ved);
 
@@ -59,8 +59,8 @@ namespace ListExport
                             String metadataRule1 = "[DateTimeValue=" + vsd.Date.ToString() + "]";
                             ExportRules rule1 = new ExportRules(displayRule1, metadataRule1);
                             ExportSettings.ItemMetadataRules.Add(rule1);
-                            String displayRule2 = "[DateTimeValue=" + ExportSettings.FileOptions.VersionStartDate.Date.ToString() + "]";
-                            String metadataRule2 = "[DateTimeValue=" + vsd.Date.ToString() + "]";
+                            String displayRule2 = "[DateTimeValue=" + ExportSettings.FileOptions.VersionEndDate.Date.ToString() + "]";
+                            String metadataRule2 = "[DateTimeValue=" + ved.Date.ToString() + "]";
                             ExportRules rule2 = new ExportRules(displayRule2, metadataRule2);
                             ExportSettings.ItemMetadataRules.Add(rule2);
                         }
