@@ -142,9 +142,10 @@ namespace ListExport
                                     }
                                     catch (Exception exp)
                                     {
-                                        // A failing column is logged and skipped. The loop
-                                        // continues with the next column.
+                                        // A failing column is logged and written as an empty
+                                        // value. The loop continues with the next column.
                                         LogProvider.GetLogger().WriteToLog(StringTable.ReadText0302(), StringTable.ReadText0312(), exp.Message);
+                                        xmlHelper.WriteValue("");
                                     }
                                 }
 
@@ -966,8 +967,8 @@ namespace ListExport
                 if (strDelimiter == string.Empty)
                     strDelimiter = StringTable.ReadStringAt2160Len2();
 
-                // OpenOrCreate does not truncate an existing file. Writing starts at offset zero.
-                using (System.IO.FileStream fs = new System.IO.FileStream(fileName, System.IO.FileMode.OpenOrCreate))
+                // Create truncates an existing file. Writing starts at offset zero.
+                using (System.IO.FileStream fs = new System.IO.FileStream(fileName, System.IO.FileMode.Create))
                 {
                     // Encoding.Unicode writes UTF-16 little-endian with a byte-order mark.
                     using (System.IO.StreamWriter sw = new System.IO.StreamWriter(fs, System.Text.Encoding.Unicode))
