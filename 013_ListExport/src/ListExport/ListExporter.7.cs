@@ -156,9 +156,10 @@ namespace ListExport
                             }
                             else
                             {
-                                // A non-numeric value here throws FormatException. This is outside
-                                // the try blocks in this method, so it ends the export loop.
-                                sourceId = Int32.Parse(dataRow[ExportStrings.aeh()].ToString());
+                                // A non-numeric value here is treated like an empty value, so the
+                                // export loop goes on with the remaining rows.
+                                int parsedSourceId;
+                                sourceId = Int32.TryParse(dataRow[ExportStrings.aeh()].ToString(), out parsedSourceId) ? parsedSourceId : 0;
                             }
                             // This column is optional. When it is absent, sourceTag keeps its
                             // value from the previous row.
