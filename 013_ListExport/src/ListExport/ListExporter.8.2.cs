@@ -182,7 +182,7 @@ namespace ListExport
 			{
 				if (attachmentTable.Rows.Count > 0)
 				{
-					dataRow = attachmentTable.Rows.Find(new object[] { listUrl });
+					dataRow = attachmentTable.Rows.Cast<DataRow>().FirstOrDefault(row => string.Equals(row[StringTable.ReadText402()] as string, listUrl));
 					if (dataRow != null)
 					{
 						attachmentRow = dataRow;
