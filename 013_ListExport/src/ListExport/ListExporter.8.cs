@@ -656,13 +656,21 @@ namespace ListExport
                                 // list, so they always refer to the list currently being exported.
                                 c.NameNormalizer.jYmgP = drDtpZ.b3xyB();
                                 c.NameNormalizer.bwv = drDtpZ.__n44743630dc4ac83e8f128480();
-                                // This sets a shared option to true for every list. It also
-                                // affects the CreateRootFolder check when ExportSiteTree runs for
-                                // sites visited after this one.
+                                // This sets a shared option to true while each list is exported.
+                                // The previous value is restored afterwards, so sites visited
+                                // after this one see the original setting.
+                                bool createRootFolder = ExportSettings.FolderOptions.CreateRootFolder;
                                 ExportSettings.FolderOptions.CreateRootFolder = true;
-                                if (ExportItem(itemFileName) == ListExporter.ProcessState.Break)
+                                try
                                 {
-                                    return ListExporter.ProcessState.Break;
+                                    if (ExportItem(itemFileName) == ListExporter.ProcessState.Break)
+                                    {
+                                        return ListExporter.ProcessState.Break;
+                                    }
+                                }
+                                finally
+                                {
+                                    ExportSettings.FolderOptions.CreateRootFolder = createRootFolder;
                                 }
                             }
                             else
