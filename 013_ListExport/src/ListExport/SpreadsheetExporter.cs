@@ -107,7 +107,7 @@ namespace ListExport
                             {
                                 Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt12488Len26(), StringTable.ReadStringAt11602Len36(), ex.Message);
                             }
-                            flag = this.OpenConnection();
+                            flag = true;
                         }
                         else
                         {
@@ -183,7 +183,7 @@ namespace ListExport
             StringBuilder builder3 = null;
             try
             {
-                if (this.openMode == FileMode.Open)
+                if (this.openMode == FileMode.Open && this.recordEnumerator == null)
                 {
 
 
@@ -437,9 +437,10 @@ namespace ListExport
                 {
                     this.dataAdapter.Update(this.dataSet, this.tableName);
                 }
-                // 0x100000 is 1,048,576, the sheet row limit: the rest is flushed, the adapter,
-                // set and table are dropped, and writing goes on in the next free sheet.
-                if (this.rowCount == 0x100000)
+                // 0x100000 is 1,048,576, the sheet row limit, less one row for the header: the rest
+                // is flushed, the adapter, set and table are dropped, and writing goes on in the
+                // next free sheet.
+                if (this.rowCount == 0x100000 - 1)
                 {
                     this.dataAdapter.Update(this.dataSet, this.tableName);
                     this.dataAdapter.Dispose();
