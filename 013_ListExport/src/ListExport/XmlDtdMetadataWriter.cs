@@ -150,7 +150,7 @@ namespace ListExport
                         StringTable.ReadStringAt486Len14(), this.dataFileDirectory, fName));
 
                     currentDataFileName = string.Format(StringTable.ReadStringAt3824Len30(), 
-                        alternateXMLFileName, fileName, ItemCounter);
+                        alternateXMLFileName, fName, ItemCounter);
 
                     if (FileHelper.FileExists(currentDataFileName))
                     {
