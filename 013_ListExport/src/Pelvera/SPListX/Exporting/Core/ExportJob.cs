@@ -172,9 +172,9 @@ namespace Pelvera.SPListX.Exporting.Core
                         // segments throws IndexOutOfRangeException.
                         string[] tmpstr = value.Attributes[StringResources.PathAttribute()].Value.ToString().Split('\\');
                         string strulr = tmpstr[0] + '\\' + tmpstr[2];
-                        // The dictionary is cleared after each entry, but a field whose title
-                        // repeats one of these fixed keys, or another field's title, makes Add
-                        // throw within the same entry.
+                        // The dictionary is cleared after each entry; a field whose title
+                        // repeats one of these fixed keys, or another field's title, is skipped
+                        // within the same entry.
                         keyValuePairs.Add(StringResources.FileNameKey(), value.Attributes[StringResources.NameAttribute()].Value);
                         keyValuePairs.Add(StringResources.PathKey(), strulr);
                         keyValuePairs.Add(StringResources.ModifiedKey(), GetCorrectedLocalDateTime(value.Attributes[StringResources.ModifiedKey()].Value, objFileExportOperationEventArgs).ToString());
@@ -208,7 +208,7 @@ namespace Pelvera.SPListX.Exporting.Core
                                 // left by the first, empty accumulator is trimmed off.
                                 node.InnerText = FormattedMultipleChoiceText.TrimStart(';');
                             }
-                            keyValuePairs.Add(el.GetTitle(), node.InnerText);
+                            if (!keyValuePairs.ContainsKey(el.GetTitle())) keyValuePairs.Add(el.GetTitle(), node.InnerText);
 
                         }
 
@@ -285,9 +285,9 @@ namespace Pelvera.SPListX.Exporting.Core
                 strTime = result.ToString(StringResources.DayFormat()) + StringResources.Separator() + lstMonthsName[result.Month] + StringResources.Separator() + result.ToString(StringResources.YearFormat()) + StringResources.Separator() + result.ToString(StringResources.HourFormat()) + StringResources.TimeSeparator() + result.ToString(StringResources.MinuteFormat()) + StringResources.TimeSeparator() + result.ToString(StringResources.SecondFormat()) + StringResources.TimeSuffix();
 
                 CultureInfo enUsCi = new CultureInfo(objFileExportOperationEventArgs.GetListInfo().GetLocaleId(), false);
-                // TryParse sets the result to DateTime.MinValue when it fails, so an unparseable
-                // rebuilt string returns MinValue rather than the value parsed above.
-                DateTime.TryParse(strTime, enUsCi, DateTimeStyles.AssumeUniversal, out result);
+                // When the rebuilt string cannot be parsed, the value parsed above is kept.
+                DateTime parsedLocal;
+                if (DateTime.TryParse(strTime, enUsCi, DateTimeStyles.AssumeUniversal, out parsedLocal)) result = parsedLocal;
             }
             catch (Exception ex)
             {
