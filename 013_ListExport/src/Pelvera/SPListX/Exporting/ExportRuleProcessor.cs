@@ -309,6 +309,7 @@ namespace Pelvera.SPListX.Exporting
                         if (rules.InternalRule.Contains(Strings.DateFunc))
                         {
                             DateTime todaysDate; DateTime nextWeekDate;
+                            string firstColumnName = rules.InternalRule.Substring(0, Math.Max(firstComma, 0));
                             // The range name is the text after the last Comma in DisplayRule,
                             // minus its final character. For example, with the last comma at index
                             // 10 and a length of 30, this takes 18 characters, indexes 11 to 28,
@@ -321,11 +322,10 @@ namespace Pelvera.SPListX.Exporting
                             if (string.Equals(ruleName, Strings.Within_This_Week, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 getWeek(Constants.DateRangeEnum.WithinThisWeek, out todaysDate, out nextWeekDate);
-                                // The rewritten list rule starts with Comma and keeps nothing that
-                                // came before the first Comma. The folder and item builders keep
-                                // that leading part. ToShortDateString uses the current culture,
+                                // The rewritten list rule keeps the text before the first Comma,
+                                // as the folder and item builders do. ToShortDateString uses the current culture,
                                 // so the date text depends on the machine's regional settings.
-                                ruleString = Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
+                                ruleString = firstColumnName + Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
                                              Constants.Strings.AND + columnName + Constants.Strings.LessThanEqual + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
 
                                 // This overwrites the rule object in
@@ -336,7 +336,7 @@ namespace Pelvera.SPListX.Exporting
                             else if (string.Equals(ruleName, Strings.Within_This_Month, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 getWeek(Constants.DateRangeEnum.WithinThisMonth, out todaysDate, out nextWeekDate);
-                                ruleString = Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
+                                ruleString = firstColumnName + Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
                                              Constants.Strings.AND + columnName + Constants.Strings.LessThanEqual + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
 
                                 rules.InternalRule = ruleString;
@@ -344,7 +344,7 @@ namespace Pelvera.SPListX.Exporting
                             else if (string.Equals(ruleName, Strings.Within_Last_Week, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 getWeek(Constants.DateRangeEnum.WithinLastWeek, out todaysDate, out nextWeekDate);
-                                ruleString = Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
+                                ruleString = firstColumnName + Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
                                              Constants.Strings.AND + columnName + Constants.Strings.LessThanEqual + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
 
                                 rules.InternalRule = ruleString;
@@ -352,7 +352,7 @@ namespace Pelvera.SPListX.Exporting
                             else if (string.Equals(ruleName, Strings.Within_Last_Month, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 getWeek(Constants.DateRangeEnum.WithinLastMonth, out todaysDate, out nextWeekDate);
-                                ruleString = Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
+                                ruleString = firstColumnName + Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
                                              Constants.Strings.AND + columnName + Constants.Strings.LessThanEqual + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
 
                                 rules.InternalRule = ruleString;
@@ -362,21 +362,21 @@ namespace Pelvera.SPListX.Exporting
                                 getWeek(Constants.DateRangeEnum.ChangedOnToday, out todaysDate, out nextWeekDate);
                                 // The single-day ranges produce one equality test on the second
                                 // date that getWeek returns. The first date is not used here.
-                                ruleString = Constants.Strings.Comma + columnName + Constants.Strings.EqualTo + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
+                                ruleString = firstColumnName + Constants.Strings.Comma + columnName + Constants.Strings.EqualTo + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
 
                                 rules.InternalRule = ruleString;
                             }
                             else if (string.Equals(ruleName, Strings.Changed_On_Y_day, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 getWeek(Constants.DateRangeEnum.ChangedOnYesterday, out todaysDate, out nextWeekDate);
-                                ruleString = Constants.Strings.Comma + columnName + Constants.Strings.EqualTo + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
+                                ruleString = firstColumnName + Constants.Strings.Comma + columnName + Constants.Strings.EqualTo + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
 
                                 rules.InternalRule = ruleString;
                             }
                             else if (string.Equals(ruleName, Strings.Last_One_Week, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 getWeek(Constants.DateRangeEnum.LastOneWeek, out todaysDate, out nextWeekDate);
-                                ruleString = Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
+                                ruleString = firstColumnName + Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
                                              Constants.Strings.AND + columnName + Constants.Strings.LessThanEqual + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
 
                                 rules.InternalRule = ruleString;
@@ -384,7 +384,7 @@ namespace Pelvera.SPListX.Exporting
                             else if (string.Equals(ruleName, Strings.Last_Two_Week, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 getWeek(Constants.DateRangeEnum.LastTwoWeek, out todaysDate, out nextWeekDate);
-                                ruleString = Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
+                                ruleString = firstColumnName + Constants.Strings.Comma + columnName + Constants.Strings.GreaterThanEqual + todaysDate.ToShortDateString() + Constants.Strings.CloseBracket +
                                              Constants.Strings.AND + columnName + Constants.Strings.LessThanEqual + nextWeekDate.ToShortDateString() + Constants.Strings.Semicolon;
 
                                 rules.InternalRule = ruleString;
@@ -405,8 +405,8 @@ namespace Pelvera.SPListX.Exporting
         }
 
         /// <summary>
-        /// Same rewrite as BuildListRules, but each rewritten rule keeps the text before the first
-        /// Comma, and the result goes into folderString.
+        /// Same rewrite as BuildListRules, keeping the text before the first Comma, with the
+        /// result going into folderString.
         /// </summary>
         private void BuildFolderRules(List<ExportRules> lstMetadataRules)
         {
