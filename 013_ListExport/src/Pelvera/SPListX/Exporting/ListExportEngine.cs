@@ -66,8 +66,8 @@ namespace Pelvera.SPListX.Exporting
                             AddLogEntry(_logItemUrl, _logTargetPath, 0d, 0d, 0d, 0d);
                             UpdateSummary();
                             // This flag records that retrieval failed for this URL. _currentFolder
-                            // and _currentList are left as they were, so the dispatch below may
-                            // still act on them.
+                            // and _currentList are left as they were, and the dispatch below
+                            // skips them.
                             _retrieveFailed = true;
                             _logStatus = LocalizedMessage.ModelStatusModelPackageRetrieved;
                             NotifyStatusChanged();
@@ -84,6 +84,7 @@ namespace Pelvera.SPListX.Exporting
                                     _currentList.Dispose();
                                     _currentList = null;
                                 }
+                                _currentFolder = null;
                                 _currentList = (SPList)remoteObject;
                             }
                             else
@@ -170,12 +171,12 @@ namespace Pelvera.SPListX.Exporting
 
                     // This runs both after a fresh retrieval and when the previous model is
                     // reused. A folder takes priority over the list-level tree walk.
-                    if (_currentFolder != null)
+                    if (!_retrieveFailed && _currentFolder != null)
                     {
                         ResetFolderState();
                         StartExport("");
                     }
-                    else if (_currentList != null)
+                    else if (!_retrieveFailed && _currentList != null)
                     {
                         SiteNode parentSite = _currentList.GetParentWeb();
                         // An empty Guid stands for a parent web that is not really there. In that
@@ -436,7 +437,7 @@ namespace Pelvera.SPListX.Exporting
                     // ExportCurrentFolder reads the root path from this field, so it must be set
                     // before the loop.
                     _exportRootPath = path;
-                    foreach (SPFolder folder in list.GetFolders())
+                    foreach (SPFolder folder in folders)
                     {
                         try
                         {
