@@ -326,7 +326,9 @@ namespace Pelvera.SPListX.Exporting.Model
                         System.IO.File.Delete(this.GetItemsFilePath());
                         // This reads SearchItems, which can run InitializeItems as a side effect.
                         // It happens only when an items file was found and deleted.
-                        this.SearchItems.Items = null;
+                        App.ExportFilters.ItemSource searchItems = this.SearchItems;
+                        if (searchItems != null)
+                            searchItems.Items = null;
                     }
                 }
                 return true;
@@ -461,6 +463,7 @@ namespace Pelvera.SPListX.Exporting.Model
         /// </summary>
         System.Data.DataTable _exportedItems;
 
+        [XmlIgnore()]
         public System.Data.DataTable ExportedItems
         {
             get { return _exportedItems; }
