@@ -160,6 +160,10 @@ namespace Pelvera.SPListX.Exporting
                         }
                     }
 
+                    if (string.Equals(Convert.ToString(columnRows[_Strings.ExportColumnCol_ListUrl]), listUrl))
+                    {
+                        folderPath = Convert.ToString(columnRows[_Strings.ExportColumnCol_FolderPath]);
+                    }
                     // The roll-up starts one folder level above this row, so the row's own totals
                     // are not added to itself.
                     childIndex = folderPath.LastIndexOf(_Strings.MetadataSeparator);
@@ -762,12 +766,19 @@ dr[_Strings.TemplateName].ToString() }));
             {
                 if (_dtContentTypeMobColumn.Rows.Count > 0)
                 {
-                    dr = _dtContentTypeMobColumn.Rows.Find(new object[] { ContentTypeName });
-                    if (dr != null)
+                    foreach (DataRow row in _dtContentTypeMobColumn.Rows)
                     {
-                        templateRow = dr;
-                        templateRow[_Strings.ContentTypeMobColumnColumnOrder] = ColumnOrder;
-                        _dtContentTypeMobColumn.AcceptChanges();
+                        if (!string.Equals(Convert.ToString(row[_Strings.ContentTypeMobColumnContentTypeName]), ContentTypeName))
+                        {
+                            continue;
+                        }
+                        dr = row;
+                        if (dr != null)
+                        {
+                            templateRow = dr;
+                            templateRow[_Strings.ContentTypeMobColumnColumnOrder] = ColumnOrder;
+                            _dtContentTypeMobColumn.AcceptChanges();
+                        }
                     }
                 }
             }
