@@ -148,8 +148,8 @@ namespace Pelvera.SPListX.Exporting
 
             /// <summary>
             /// Any exception in this method is logged and swallowed. If that leaves no runner, the
-            /// ApplicationException below is the only sign of failure the caller gets. Both
-            /// branches wrap the current m_ExportHandler.
+            /// ApplicationException below is the only sign of failure the caller gets. Each
+            /// branch wraps the handler it prepares.
             /// </summary>
             private ExportTaskRunner CreateFallbackRunner()
             {
@@ -181,7 +181,7 @@ namespace Pelvera.SPListX.Exporting
                             schemaItemErrorWrite = new SchemaRuleFolder();
                         }
                         schemaItemErrorWrite.Prepare(m_ExportWrapper, oSPList, m_ItemAttachmentMetadataExport, m_SPDItemMetadata, strWebServiceSubTaskRunnerUncl);
-                        webpartnotify = new SPDlErrorExport(m_ExportHandler);
+                        webpartnotify = new SPDlErrorExport(schemaItemErrorWrite);
                     }
                     else
                     {
@@ -190,7 +190,7 @@ namespace Pelvera.SPListX.Exporting
                         strLibraryUrlDecepFlag = string.Format(bgString.GetString(33), strWebServiceSubTaskRunnerUncl, iTotalSubTaskCnt = iTotalSubTaskCnt + 1);
                         SchemaErrorWrite schemaerrorwrite = new SchemaErrorWrite();
                         schemaerrorwrite.Prepare(m_ExportWrapper, oSPList, m_ItemAttachmentMetadataExport, m_SPDItemMetadata, strLibraryUrlDecepFlag);
-                        webpartnotify = new SPDlErrorExport(m_ExportHandler);
+                        webpartnotify = new SPDlErrorExport(schemaerrorwrite);
                     }
                 }
                 catch (Exception ex)
@@ -368,6 +368,7 @@ namespace Pelvera.SPListX.Exporting
                                         m_SPDListItems.sSPDlErrorHandler = null;
                                     }
                                     m_SPDListItems.sSPDlErrorHandler = (SPWeb)returnObject;
+                                    m_SPDListItems.oSPFindWeb = null;
                                 }
                                 else
                                 {
