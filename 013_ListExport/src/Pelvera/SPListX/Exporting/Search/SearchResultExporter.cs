@@ -418,7 +418,7 @@ namespace Pelvera.SPListX.Exporting.Search
                                                 }
                                                 else
                                                 {
-                                                    SearchBySkipCount(searchStartRow, searchRowLimit);
+                                                    SearchBySkipCount(searchStartRow - 1, searchRowLimit);
                                                 }
                                                 srchPgCnt++;
                                                 ProcessSearchResults();
@@ -439,7 +439,7 @@ namespace Pelvera.SPListX.Exporting.Search
                                             }
                                             else
                                             {
-                                                SearchBySkipCount(searchStartRow, searchRowLimit);
+                                                SearchBySkipCount(searchStartRow - 1, searchRowLimit);
                                             }
                                         }
                                     }
