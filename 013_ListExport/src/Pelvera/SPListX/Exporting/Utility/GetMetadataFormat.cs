@@ -440,13 +440,11 @@ namespace Pelvera.SPListX.Exporting.Utility
         {
             try
             {
-                // If TryParse fails, the out parameter is set to DateTime.MinValue, so an
-                // unparsable value is exported as MinValue in the chosen format, not as the
-                // original text.
+                // If TryParse fails, the value is not formatted, so an empty or unparsable
+                // value is exported as the original text.
                 DateTime _date = DateTime.Now;
 
-                DateTime.TryParse(dateValue, out _date);
-                if (!string.IsNullOrEmpty(_date.ToString()))
+                if (DateTime.TryParse(dateValue, out _date))
                 {
                     // An invalid format string makes ToString throw. The catch then returns the
                     // original dateValue.
