@@ -22,9 +22,9 @@ namespace App.Resources
             try
             {
                 int index = 0;
-                // Text that does not parse gives index 0, the first choice. An index out of range
+                // Text that does not parse returns the raw value. An index out of range
                 // throws, is logged, and the raw value is returned.
-                int.TryParse(DefaultValue, out index);
+                if (!int.TryParse(DefaultValue, out index)) return DefaultValue;
 
                 if (Field.__nc7f9c0771b0438e0da885fae().Count > 0 && Field.__nc7f9c0771b0438e0da885fae()[index] != null)
                 {
