@@ -27,9 +27,9 @@ namespace App.Resources
                 // The email comes back through the ref argument and the display name as the return
                 // value.
                 string displayName = GetUserDetails(ref email);
-                // The arguments go in the order (email, displayName), while ApplyFormat takes
-                // (displayName, email), so the two placeholders receive each other's value.
-                return ApplyFormat(email, displayName, exportTimeZoneFormat.customFormat);
+                // The arguments go in the order (displayName, email), matching the order ApplyFormat
+                // takes, so each placeholder receives its own value.
+                return ApplyFormat(displayName, email, exportTimeZoneFormat.customFormat);
             }
             catch (Exception ex)
             {
