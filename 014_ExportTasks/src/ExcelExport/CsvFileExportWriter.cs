@@ -195,17 +195,19 @@ namespace ExcelExport
 
         internal override void CloseFile()
         {
-            // Both the writer and the stream are disposed. Because the fields are not reset to
-            // null, a later write sees non-null disposed objects and does not reopen the file.
+            // Both the writer and the stream are disposed. The fields are reset to null, so a
+            // later write reopens the file.
             if ((this.writer != null))
             {
                 this.writer.Close();
                 this.writer.Dispose();
+                this.writer = null;
             }
             if ((this.fileStream != null))
             {
                 this.fileStream.Close();
                 this.fileStream.Dispose();
+                this.fileStream = null;
             }
         }
 
