@@ -150,7 +150,7 @@ namespace ExcelExport
                     _colTitle = System.Xml.XmlConvert.DecodeName(val);
                     if (_colTitle != "")
                     {
-                        WriteStringCell(columnNames[j], _colTitle, sheetWriter, 1);
+                        WriteStringCell(string.Concat(columnNames[j], currentRowIndex.ToString()), _colTitle, sheetWriter, 1);
                     }
                 }
 
@@ -176,8 +176,8 @@ namespace ExcelExport
 
             try
             {
-                // Checked once per call, before the batch, so a switch to a new sheet happens only
-                // between batches.
+                // Checked before the batch and again before each row, so no row is written past
+                // the sheet row limit.
                 if (currentRowIndex > MaxRowsPerSheet)
                 {
                     StartNewSheet();
@@ -196,6 +196,7 @@ namespace ExcelExport
                     {
                         if (_item.Value != null)
                         {
+                            StartNewSheet();
                             sheetWriter.WriteStartElement(new Row() { RowIndex = currentRowIndex });
                             Dictionary<string, string> _item1 = _item.Value;
                             for (int j = 0; j <= _colCount - 1; j++)
@@ -220,7 +221,7 @@ namespace ExcelExport
                                     if (_jcol == StringTable.FirstLinkColumn() || _jcol == StringTable.SecondLinkColumn() || _jcol == StringTable.ReadText358())
                                     {
                                         string _linkvalue = Converters.LinkEncoder.Encode(val);
-                                        Cell linkCell = new Cell() { CellValue = new CellValue(_linkvalue), CellReference = _colName[j], DataType = CellValues.String, StyleIndex = 0U };
+                                        Cell linkCell = new Cell() { CellValue = new CellValue(_linkvalue), CellReference = string.Concat(_colName[j], currentRowIndex.ToString()), DataType = CellValues.String, StyleIndex = 0U };
                                         linkCell.CellFormula = new CellFormula(string.Format(StringTable.DecodeAt30884Len36(), _linkvalue, _linkvalue));
                                         WriteCellElement(linkCell);
                                     }
@@ -398,15 +399,14 @@ namespace ExcelExport
                             // holds.
                             Session.NextSheetId = (uint)_sheets.Count() + 1;
                         }
-                        // The row counter is reset only in this branch; when the sheet list is
-                        // newly created it keeps its previous value.
-                        currentRowIndex = 1;
                         Session.NextSheetId++;
                     }
                     else
                     {
                         _sheets = Session.WorkbookPart.Workbook.AppendChild(new Sheets());
                     }
+                    // Rows start at 1 on a new sheet, whether or not the sheet list existed.
+                    currentRowIndex = 1;
 
 
                     // Built only when the workbook has no stylesheet yet, so later sheets reuse it
