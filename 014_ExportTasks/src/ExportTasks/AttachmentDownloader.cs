@@ -116,14 +116,14 @@ namespace ExportTasks
                         {
                             using (ZipArchive archive = ZipFile.OpenRead(zipFilePath))
                             {
-                                // Matches by substring of the entry name, so an entry whose path
-                                // only contains this file name also counts as existing.
-                                existingEntry = archive.Entries.Where(entry => entry.FullName.Contains(fileName)).FirstOrDefault();
+                                // Matches by the entry's file name, so only an entry with exactly
+                                // this file name counts as existing.
+                                existingEntry = archive.Entries.Where(entry => entry.Name == fileName).FirstOrDefault();
                             }
                         }
                         else
                         {
-                            existingEntry = _SubTask.ZipWriter?.Archive?.Entries.Where(entry => entry.FullName.Contains(fileName)).FirstOrDefault();
+                            existingEntry = _SubTask.ZipWriter?.Archive?.Entries.Where(entry => entry.Name == fileName).FirstOrDefault();
                         }
 
                         fileExists = existingEntry != null;
@@ -386,7 +386,7 @@ namespace ExportTasks
 
                 // The zip writer is created lazily by the first attachment that completes, and
                 // then shared by the task.
-                if (SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging && _SubTask.ZipWriter == null)
+                if (SharePointListExporter.TaskSettings.CompressionSettings.EnablePackaging && SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging && _SubTask.ZipWriter == null)
                 {
                     #region assignDirectoryForAttachmentCompress
                     _SubTask.ZipPath = _DestinationFolder;
