@@ -116,7 +116,7 @@ namespace ExportTasks
 						await this.EnumerateVersionsAsync();
 						if (this.VersionMap.Count > 0 && (await ExportItem.GetUrlAsync()) != null)
 						{
-							if (SharePointListExporter.TaskSettings.Metadata.CreateMetadataForEachFile && !this.IsFirstExport)
+							if (SharePointListExporter.TaskSettings.Metadata.CreateMetadataForEachFile && !this.IsFirstExport && this.MetadataWriter != null)
 							{
 								await this.MetadataWriter.InitializeExportAsync();
 							}
