@@ -272,7 +272,7 @@ namespace ExportTasks
                 // value for this item.
                 if (!task.ExportSettings.nDxSL.agr.ImportTopLevelOnly && !task.ExportSettings.nDxSL.agr.ImportWithFolderStructure && !task.ExportSettings.nDxSL.agr.ImportFolderStructureOnly && !task.ExportSettings.nDxSL.agr.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.nDxSL.ags))
                 {
-                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.nDxSL.ags.Trim(), zp.__naca6d4e37debfe7d592652fd());
+                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.nDxSL.ags.Trim(), Convert.ToInt64(zo.__n75d6f53eed260574c386292f()));
                 }
                 if (subFolder != "")
                 {
