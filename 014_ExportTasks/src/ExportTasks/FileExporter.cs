@@ -198,6 +198,7 @@ namespace ExportTasks
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.xmw2z = exception.Message;
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
+                canExport = false;
             }
             return canExport;
         }
@@ -302,6 +303,7 @@ namespace ExportTasks
                 );
 
                 string webDirectory = string.Empty;
+                string columnDirectory = null;
                 this.exportFolder = string.Empty;
                 string baseFolder = this.SourceKey;
                 // Everything after parentWeb's length, trimmed of slashes, is taken as the item's
@@ -351,6 +353,7 @@ namespace ExportTasks
                 if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.ags))
                 {
                     webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), await this.tf.__naca6d4e37debfe7d592652fd());
+                    columnDirectory = webDirectory;
                 }
 
                 Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
@@ -383,6 +386,12 @@ namespace ExportTasks
                     webDirectory = string.Empty;
                 }
                 
+                // A column value that is still in use must stay inside the base folder.
+                if (!string.IsNullOrEmpty(webDirectory) && webDirectory == columnDirectory && IsUnsafeRelativePath(webDirectory))
+                {
+                    throw new System.InvalidOperationException();
+                }
+
                 // An empty webDirectory means the base folder itself. Path.Combine is skipped
                 // there so no trailing separator is added.
                 this.exportFolder = string.IsNullOrEmpty(webDirectory)
@@ -440,6 +449,22 @@ namespace ExportTasks
             }
         }
         
+        internal static bool IsUnsafeRelativePath(string path)
+        {
+            if (System.IO.Path.IsPathRooted(path))
+            {
+                return true;
+            }
+            foreach (string segment in path.Split('/', '\\'))
+            {
+                if (segment.Trim(' ', '.').Length == 0 && segment.Contains(".."))
+                {
+                    return true;
+                }
+            }
+            return false;
+        }
+
         protected override async System.Threading.Tasks.Task ExecuteAsync()
         {
             try
