@@ -233,7 +233,7 @@ namespace ExportTasks
 							candidateName = result.Replace(StringTable.ReadTextAt13850Length6(), num2.ToString()) + Path.GetExtension(fileName);
 						}
 						// The extension was only added for comparison and is dropped again here.
-						result = Path.GetFileNameWithoutExtension(candidateName);
+						result = candidateName.Substring(0, candidateName.Length - Path.GetExtension(fileName).Length);
 					}
 				}
 			}
@@ -469,13 +469,13 @@ namespace ExportTasks
 				text = text.Replace(StringTable.ReadTextAt6348Length36(), DateTime.Now.ToString(StringTable.ReadTextAt10436Length28()));
 				text = text.Replace(StringTable.ReadTextAt20728Length12(), Guid.NewGuid().ToString());
 				text = text.Replace(StringTable.ReadTextAt10016Length22(), listItem?.GetTitle() ?? string.Empty);
-				// The presence check and the replacement use different token texts; only the
-				// replaced one is numbered.
+				// The presence check and the replacement use the same token text, which is
+				// numbered.
 				bool flag = text.Contains(StringTable.ReadTextAt25786Length24());
 				if (flag)
 				{
 					int num = 1;
-					text = text.Replace(StringTable.ReadTextAt1440Length24(), StringTable.ReadTextAt13850Length6());
+					text = text.Replace(StringTable.ReadTextAt25786Length24(), StringTable.ReadTextAt13850Length6());
 					string text2 = text.Replace(StringTable.ReadTextAt13850Length6(), num.ToString());
 					folderPath = string.Format(StringTable.ReadTextAt10290Length20(), folderPath, text2, extension);
 					while (LongPathFile.FileExists(folderPath))
