@@ -110,10 +110,10 @@ namespace ExportTasks
                 {
                     App.Sharepoint.Export.ExportResultInfo ruleResult;
                     ruleResult = new App.Sharepoint.Export.ExportResultInfo();
-                    // This is the parent path: the item name is removed and the trailing '/'
-                    // trimmed. Replace removes every occurrence of the name, not just the last
-                    // segment.
-                    string itemPath = SourceItem.GetServerRelativeUrl()?.Replace(CurrentItemName, "");
+                    // This is the parent path: the last segment (the item name) is removed and the
+                    // trailing '/' trimmed.
+                    string itemPath = SourceItem.GetServerRelativeUrl();
+                    itemPath = itemPath.Substring(0, itemPath.LastIndexOf('/') + 1);
                     itemPath = itemPath.TrimEnd('/');
                     // ExtraColumnsList collects the URLs of folders already excluded by a rule. A
                     // folder whose parent is in that list is excluded too, and its own URL is
@@ -149,8 +149,8 @@ namespace ExportTasks
                         }
                     }
                 } 
-                // canExport is never set to false, so an exception caught below still returns true
-                // after marking the item failed.
+                // canExport is set to false only when an exception is caught below, after marking
+                // the item failed.
                 return canExport;
             }
             catch (System.Exception ex)
@@ -160,6 +160,7 @@ namespace ExportTasks
                 this.ResultInfo.Message = (StringTable.ReadText370());
                 this.ResultInfo.ErrorMessage = ex.Message;
                 Diagnostics2.DiagnosticLogger.GetInstance().WriteError(LogGuid, StringTable.DecodeAt16540Len28(), StringTable.ReadText331(), new string[] { ex.Message });
+                canExport = false;
             }
             return canExport;
         }
