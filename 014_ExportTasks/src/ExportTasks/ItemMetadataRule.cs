@@ -115,10 +115,9 @@ namespace ExportTasks
                     // is used again.
                     resultInfo.LastItemQuery = RuleFilter;
                 }
-                text = resultInfo.LastItemQuery;
-                // This check looks at RuleFilter, not text, and throws if RuleFilter is null; the
-                // error is caught and logged.
-                if (RuleFilter.Contains(ReadTextAt18902Length90()))
+                text = resultInfo.LastItemQuery ?? string.Empty;
+                // This check looks at text, which holds the filter or the last stored query.
+                if (text.Contains(ReadTextAt18902Length90()))
                 {
                     filterApplied = true;
                     DateTime d;
@@ -148,8 +147,8 @@ namespace ExportTasks
                            + d.ToString(ReadTextAt44Length2()) + ReadTextAt11270Length4());
                     }
                 }
-                // Unlike the check above, this one searches text, which may already have been
-                // changed by the first replacement.
+                // This check also searches text, which may already have been changed by the first
+                // replacement.
                 if (text.Contains(ReadTextAt11112Length88()))
                 {
                     filterApplied = true;
