@@ -130,6 +130,7 @@ namespace ExportTasks
 
                                 var fieldValues = await TaskStore.GetFieldValueCollectionAsync();
 
+                                valueText = string.Empty;
                                 if (fieldValues.ContainsKey(listVersion))
                                     valueText = fieldValues[listVersion].ValueText; 
 
