@@ -298,11 +298,14 @@ namespace ExportTasks
                 DiagnosticLogger.GetInstance().WriteLine(Guid.Empty, StringTable.TaskLogSource(), StringTable.ReadText215(), new string[] { exportResult.ToString() });
 
                 // Complete maps to Success. CouldntContinue or the default value maps to
-                // FailedInPreExecution. Incomplete is not mapped, so it keeps the initial
-                // FailedInPreExecution.
+                // FailedInPreExecution. Incomplete maps to CouldntCompleteExecution.
                 if (exportResult == ExportResult.Complete)
                 {
                     result = TaskResult.Success;
+                }
+                else if (exportResult == ExportResult.Incomplete)
+                {
+                    result = TaskResult.CouldntCompleteExecution;
                 }
                 else if (exportResult == ExportResult.CouldntContinue || exportResult == default(ExportResult))
                 {
@@ -1315,8 +1318,11 @@ namespace ExportTasks
             try
             {
                 string databasePath = string.Format(StringTable.DatabasePathFormat(), folderPath, string.Concat(listId, StringTable.NameSeparatorText(), counter));
-                database = new SqliteWriter(databasePath, default(CancellationToken));
-                await database.CreateOrOpenAsync();
+                if (database == null)
+                {
+                    database = new SqliteWriter(databasePath, default(CancellationToken));
+                    await database.CreateOrOpenAsync();
+                }
 
                 var command = new SQLiteCommand(string.Format(StringTable.CreateLogTableFormat(), StringTable.LogTableName()));
                 await database.SubmitCommandAsync(command);
@@ -1856,10 +1862,11 @@ namespace ExportTasks
             catch (Exception ex)
             {
                 DiagnosticLogger.GetInstance().WriteError(Guid.Empty, StringTable.LogSource(), StringTable.DecodeAt12516Len46(), new string[] { ex.Message });
+                exportResult = ExportResult.CouldntContinue;
+                return false;
             }
 
-            // True is returned even when opening failed. The loop then runs with whatever
-            // totalRowCount was read before the failure.
+            // True is returned only when opening succeeded.
             return true;
         }
 
