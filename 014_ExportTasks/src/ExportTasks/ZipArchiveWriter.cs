@@ -57,6 +57,11 @@ namespace ExportTasks
         private DateTime modifiedDate = DateTime.Now;
 
         /// <summary>
+        /// Size of files added in Update mode that are not yet written to disk
+        /// </summary>
+        private long pendingSize = 0;
+
+        /// <summary>
         /// ZipArchiveWriter
         /// </summary>
         /// <param name="filePath">Current zip file path</param>
@@ -113,6 +118,7 @@ namespace ExportTasks
                     Archive.Dispose();
                     Archive = null;
                 }
+                pendingSize = 0;
                 // An existing file is opened in Update mode so its entries are kept, and their
                 // names are loaded into entries so ContainsEntry and DeleteEntry can see them. A
                 // new file holds nothing, so the list is only cleared.
@@ -133,9 +139,10 @@ namespace ExportTasks
             }
             catch (Exception ex)
             {
-                // If the open fails, the error is only logged and Archive stays null. Every later
-                // add then fails, and each of those is logged one file at a time.
+                // If the open fails, the error is logged and passed on to the caller, and Archive
+                // stays null.
                 DiagnosticLogger.GetInstance().WriteError(Guid.Empty, StringTable.ReadZipWriterSource(), StringTable.DecodeAt12010Len24(), filePath, ex.Message);
+                throw;
             }
         }
 
@@ -214,6 +221,10 @@ namespace ExportTasks
                         string decompressedItemPath = NormalizeEntryName(fileSubFolderPath);
                         // Add file into zip through sub folder path
                         Archive.CreateEntryFromFile(filePath, decompressedItemPath, CompressionLevel.Optimal);
+                        if (isUpdateMode)
+                        {
+                            pendingSize += new FileInfo(filePath).Length;
+                        }
                         // Add into list the value
                         entries.Add(decompressedItemPath);
                         string cwi = string.Empty;
@@ -222,9 +233,11 @@ namespace ExportTasks
                         // file stays until DeleteTempFolder runs.
                         LongPathFile.DeleteFile(filePath, out cwi);
                         // The size is read from the file on disk. Data ZipArchive has not yet
-                        // flushed is not counted, so the split can come later than the limit.
+                        // flushed is not counted, so the split can come later than the limit. In
+                        // Update mode nothing is written until dispose, so the added file sizes
+                        // are counted as well.
                         FileInfo fileInfo = new FileInfo(zipFilePath);
-                        currentFileSize = fileInfo.Length;
+                        currentFileSize = fileInfo.Length + pendingSize;
                     }
                     catch (Exception ex)
                     {
