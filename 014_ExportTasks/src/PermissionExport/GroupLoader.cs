@@ -42,9 +42,9 @@ namespace PermissionExport
 
             group.Name=GroupName;
             group.ID=GroupId;
-            // OwnerTitle receives the group name, not GroupOwner; GroupTitle and GroupType are
+            // OwnerTitle receives GroupOwner; GroupTitle and GroupType are
             // read but only kept in fields.
-            group.OwnerTitle=GroupName;
+            group.OwnerTitle=GroupOwner;
 
             membership.GroupCollection.Add(group);
 
