@@ -188,7 +188,7 @@ namespace PermissionExport
             private string FormatRolesByMember(IList<SPRoleCache> roles)
             {
                 string result = String.Empty;
-                Dictionary<string, string> permissionsByMember = new Dictionary<string, string>();
+                List<KeyValuePair<string, string>> permissionsByMember = new List<KeyValuePair<string, string>>();
                 List<string> memberNames = new List<string>();
 
                 string permissionText = string.Empty;
@@ -205,10 +205,9 @@ namespace PermissionExport
 
                                 memberNames.Add(other.GetMemberName());
                         }
-                        // Keys are member names, so two role entries with the same member throw
-                        // here. The catch then logs the error and returns only what was formatted
-                        // before it.
-                        permissionsByMember.Add(role.GetMemberName(), role.GetPermissionMask().ToString());
+                        // Keys are member names. Each role entry is kept as its own pair, so a
+                        // member with several role entries keeps all of them.
+                        permissionsByMember.Add(new KeyValuePair<string, string>(role.GetMemberName(), role.GetPermissionMask().ToString()));
                     }
                     foreach (string memberName in memberNames)
                     {
@@ -217,7 +216,7 @@ namespace PermissionExport
                             foreach (KeyValuePair<string, string> entry in permissionsByMember)
                             {
                                 string description = string.Empty;
-                                if (entry.Key.Contains(memberName))
+                                if (entry.Key == memberName)
                                 {
 
                                     // One mask value is written out as its raw text instead of
