@@ -339,7 +339,7 @@ namespace Logging
 				writer.Dispose();
 				writer = null;
 			}
-			tracer = null;
+			tracer = new NoOpTracer();
 		}
 	}
 }
