@@ -464,7 +464,7 @@ namespace App.Migration
 						// The argument order must match the placeholders in MetadataRequestFormat.
 						// Three slots are always empty, and the last carries the default value
 						// only when a publish is needed.
-						byte[] buffer = Encoding.UTF8.GetBytes(string.Format(Strings.MetadataRequestFormat(), file.GetWeb().GetId(), file.GetUrl(), createdBy, modifiedBy, createdKind, createdText, modifiedKind, modifiedText, approvalStatusText, approvalComment, "", "", "", isPublishNeeded ? Strings.DefaultValue() : ""));
+						byte[] buffer = Encoding.UTF8.GetBytes(string.Format(Strings.MetadataRequestFormat(), file.GetWeb().GetId(), System.Security.SecurityElement.Escape(file.GetUrl()), System.Security.SecurityElement.Escape(createdBy), System.Security.SecurityElement.Escape(modifiedBy), createdKind, createdText, modifiedKind, modifiedText, approvalStatusText, System.Security.SecurityElement.Escape(approvalComment), "", "", "", isPublishNeeded ? Strings.DefaultValue() : ""));
 						int remaining = buffer.Length;
 						httpWebRequest.ContentLength = remaining;
 						requestStream = httpWebRequest.GetRequestStream();
