@@ -88,7 +88,7 @@ namespace App.Migration
                                             Logging.ExportLogger.GetInstance().WriteToLog(Strings.LogSourceExport(), Strings.LogRollupOverwrite(), rollUpEx.Message);
                                         }
                                     }
-                                    else
+                                    else if (bolExpStatus)
                                     {
                                         strBaseErrMsg = "";
                                         if (SiteSettings.IsVersioningEnabled())
@@ -370,7 +370,7 @@ namespace App.Migration
                                         itemsRead += itemSize;
                                         itemSuccess++;
                                     }
-                                    else
+                                    else if (bolExpStatus)
                                     {
                                         strBaseErrMsg = "";
                                         // The target folder is looked up from the parent folder's
@@ -536,7 +536,7 @@ namespace App.Migration
 
             // The template's approval setting is used only when BuildApprovalStatusSuffix returned
             // no detail.
-            if (approvalDetail == "")
+            if (approvalDetail == "" && ColumnMappingTemplate != null)
             {
                 string approvalKey = "";
                 switch (ColumnMappingTemplate.MetadataSettings.FileContentApprovalStatus)
