@@ -871,9 +871,9 @@ namespace App.Migration
 
                             string webServerRelativeFileUrl = spSourceMgFolder.RelativeUrl;
 
-                            // The folder is reached through GetFileByServerRelativeUrl and its
+                            // The folder is reached through GetFolderByServerRelativeUrl and its
                             // ListItemAllFields, using the item's relative URL.
-                            Microsoft.SharePoint.Client.File currentFile = destClientContext.Web.GetFileByServerRelativeUrl(webServerRelativeFileUrl);
+                            Microsoft.SharePoint.Client.Folder currentFile = destClientContext.Web.GetFolderByServerRelativeUrl(webServerRelativeFileUrl);
 
                             ListItem fileListItem = currentFile.ListItemAllFields;
                             Microsoft.SharePoint.Client.List currentFileList = fileListItem.ParentList;
