@@ -145,7 +145,7 @@ namespace App.Migration
                         }
                     }
 
-                    if (ColumnMappingTemplate.MetadataSettings.ImportFileModifiedBy == true)
+                    if (ColumnMappingTemplate.MetadataSettings.ImportFolderCreatedBy == true)
                     {
                         if ((folderCreatedBy != Strings.DefaultUser()) && (folderCreatedBy != Strings.SystemUser()))
                         {
@@ -153,7 +153,7 @@ namespace App.Migration
                         }
                     }
 
-                    if (ColumnMappingTemplate.MetadataSettings.ImportFileModifiedBy == true)
+                    if (ColumnMappingTemplate.MetadataSettings.ImportFolderModifiedBy == true)
                     {
                         if ((folderModifiedBy != Strings.DefaultUser()) && (folderModifiedBy != Strings.SystemUser()))
                         {
