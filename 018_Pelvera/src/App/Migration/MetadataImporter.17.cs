@@ -265,9 +265,8 @@ namespace App.Migration
                 #endregion
 
                 #region Export FormWebpart Content
-                // Unlike the other sections, this one has no handler of its own. A failure here
-                // goes to the outer handler, and the landing page and other-page sections are then
-                // skipped.
+                // A failure for one list or form is logged, and the remaining forms, the landing
+                // page and other-page sections still run.
                 if (ExportConfig.Webparts.formWebparts == 0)
                 {
                     ExportLogger.GetInstance().WriteToLog(Strings.StrClassName(), Strings.StrMethodName(), Strings.ExportContent_FormWebpartStarting());
@@ -281,6 +280,8 @@ namespace App.Migration
                     // formPackages is enumerated without a null check.
                     foreach (MigrationGroup package in formPackages)
                     {
+                        try
+                        {
                         // Progress is shown per list first, then per form file below.
                         _ExportingFile = package.Source.GetViewUrl();
                         _ListID = package.Target.GetViewUrl();
@@ -297,6 +298,8 @@ namespace App.Migration
 
                         foreach (string strSourceFileName in arFilesForNewPage)
                         {
+                            try
+                            {
                             // Full source form path, formed as view URL + "/" + file name.
                             string sourceFile = package.Source.GetViewUrl() + Strings.StrFwdSlash() +
                             strSourceFileName;
@@ -389,6 +392,16 @@ namespace App.Migration
                                     }
                                 }
                             }
+                            }
+                            catch (Exception ex)
+                            {
+                                ExportLogger.GetInstance().WriteToLog(Strings.ProcessNewPages(), Strings.ExportForWebpartSvr(), ex.Message, strSourceFileName);
+                            }
+                        }
+                        }
+                        catch (Exception ex)
+                        {
+                            ExportLogger.GetInstance().WriteToLog(Strings.ProcessNewPages(), Strings.ExportForWebpartSvr(), ex.Message);
                         }
                     }
                     ExportLogger.GetInstance().WriteToLog(Strings.StrClassName(), Strings.StrMethodName(), Strings.ExportContent_FormWebpartStop());
@@ -640,14 +653,15 @@ namespace App.Migration
                                             // The context is created here and disposed in the
                                             // finally block on every path out of this block.
                                             ClientContext tgtSiteContext = ClientContextFactory2.CreateContext(package.Target.GetWebResource().GetUrl());
+                                            List targetList = null;
+                                            bool blnVersion = false;
+                                            bool blnMVersion = false;
                                             try
                                             {
                                                 tgtSiteContext.Load(tgtSiteContext.Web);
-                                                List targetList = tgtSiteContext.Web.Lists.GetById(package.Target.GetListId());
+                                                targetList = tgtSiteContext.Web.Lists.GetById(package.Target.GetListId());
                                                 tgtSiteContext.Load(targetList);
                                                 tgtSiteContext.ExecuteQuery();
-                                                bool blnVersion = false;
-                                                bool blnMVersion = false;
                                                 // Records the original versioning flags so they can
                                                 // be restored after the field write.
                                                 blnVersion = targetList.EnableVersioning;
@@ -677,21 +691,27 @@ namespace App.Migration
                                                 targetFileValues[Strings.StrPageFilePath()] = wpseq;
                                                 targetFileValues.Update();
                                                 tgtSiteContext.ExecuteQuery();
-                                                // Restores exactly the flags recorded above, with no
-                                                // other list changes.
-                                                if (blnVersion || blnMVersion)
-                                                {
-                                                    targetList.EnableVersioning = blnVersion;
-                                                    targetList.EnableMinorVersions = blnMVersion;
-                                                    targetList.Update();
-                                                    tgtSiteContext.ExecuteQuery();
-                                                }
                                             }
                                             finally
                                             {
-                                                if (tgtSiteContext != null)
+                                                try
                                                 {
-                                                    tgtSiteContext.Dispose();
+                                                    // Restores exactly the flags recorded above, with no
+                                                    // other list changes.
+                                                    if (blnVersion || blnMVersion)
+                                                    {
+                                                        targetList.EnableVersioning = blnVersion;
+                                                        targetList.EnableMinorVersions = blnMVersion;
+                                                        targetList.Update();
+                                                        tgtSiteContext.ExecuteQuery();
+                                                    }
+                                                }
+                                                finally
+                                                {
+                                                    if (tgtSiteContext != null)
+                                                    {
+                                                        tgtSiteContext.Dispose();
+                                                    }
                                                 }
                                             }
                                         }
