@@ -432,8 +432,13 @@ namespace App.Migration
                             Pelvera.XPlica.Exporting.XPlicaListManagement12.RoleAssignment[] RoleAssignments = DAOService.GetRoleAssignments(sourceUrl, ref overwrite, ref rowNumber, ref isHighestLevel);
                             // A missing PermissionsService turns every page into a skip until the
                             // paging ends.
-                            if (RoleAssignments == null || PermissionsService == null)
+                            if (RoleAssignments == null)
                                 continue;
+                            if (PermissionsService == null)
+                            {
+                                rowNumber += RoleAssignments.Length;
+                                continue;
+                            }
 
                             // Here the stop check runs once per page, before the rows are read.
                             // The client path checks it per row.
