@@ -404,9 +404,9 @@ namespace App.Migration
                     if (plainList != string.Empty)
                     {
                         DataRow[] drFiltered = null;
-                        // With useAlternateSelect set, the second expression is used. The list and
-                        // web callers pass null there.
-                        if (useAlternateSelect)
+                        // With useAlternateSelect set and a second expression given, that
+                        // expression is used. The list and web callers pass null there.
+                        if (useAlternateSelect && listWithInternalName != null)
                             drFiltered = exportTable.Select(listWithInternalName);
                         else
                             drFiltered = exportTable.Select(plainList);
