@@ -627,7 +627,9 @@ namespace App.Migration
                 // client used by later list and site creation is pointed at it.
                 result.SetFillInAppendType(ExportConfig.Metadata.FillInFieldAppendType);
                 ViewUpdater = new SharePointListClient(result.GetUrl(), result.GetDisplayName(), destinationService, result.GetVersion());
-                return result;
+                global::ExportRequest connectedWeb = result;
+                result = null;
+                return connectedWeb;
             }
             catch (ServerConnectionException Ex)
             {
