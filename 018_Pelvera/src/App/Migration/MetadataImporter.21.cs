@@ -190,10 +190,10 @@ namespace App.Migration
                     targetFile.__nb51a80b70327edd44be69cbd().ToString();
                     try
                     {
-                        double versionNumber = System.Convert.ToDouble(eh);
+                        System.Version versionNumber = System.Version.Parse(eh);
                         if (!string.IsNullOrEmpty(existingVersionLabel))
                         {
-                            double existingVersionNumber = System.Convert.ToDouble(existingVersionLabel);
+                            System.Version existingVersionNumber = System.Version.Parse(existingVersionLabel);
                             isNewerVersion = versionNumber > existingVersionNumber;
                             Logging.ExportLogger.eWkNW().WriteToLog(Strings.bml(), Strings.cmg(), versionNumber, existingVersionNumber);
                         }
@@ -473,8 +473,9 @@ namespace App.Migration
                             jv.Add(targetFile.__n0e1977c003de40bf4804af25(), workflowNames);
                     }
 
-                    v93rl(FieldMappingSource.KsvQaZ(), SiteSettings.KsvQaZ(),
-                        documentFile.__na125081a0ea7a5c88b26f709(), targetFile.__na125081a0ea7a5c88b26f709());
+                    if ((object)documentFile != null)
+                        v93rl(FieldMappingSource.KsvQaZ(), SiteSettings.KsvQaZ(),
+                            documentFile.__na125081a0ea7a5c88b26f709(), targetFile.__na125081a0ea7a5c88b26f709());
 
                     if (ExportConfig.Webparts.option == Pelvera.XPlica.Exporting.Model.WebParts.ExportWebpartType.Empty && ExportConfig.Webparts.pageWebparts == Pelvera.XPlica.Exporting.Model.WebParts.PageWebparts.Empty)
                     {
