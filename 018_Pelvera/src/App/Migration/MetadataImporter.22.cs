@@ -195,7 +195,7 @@ namespace App.Migration
                         {
                             node.Attributes[Strings.cma()].Value = _mappedNode.xRXJGZ.ToString();
                         }
-                        else
+                        else if (hisList != null)
                         {
                             ContentTypeNode _srcNode = hisList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(node.Attributes[Strings.bep()].Value);
                             string _prevListPath = ItemLookup.__nbdad10256f4eaa36bf307de3().__n2ecfd0ecc76e720b98bf77ec(_srcNode.ANwih());
