@@ -422,10 +422,12 @@ namespace App.Migration
                         return stream;
                     }
                     FileStream fileStream = null;
+                    bool copied = false;
                     try
                     {
                         fileStream = new FileStream(tempPath, FileMode.Create, FileAccess.ReadWrite);
                         CopyStream(stream, fileStream);
+                        copied = true;
                     }
                     catch (Exception ex)
                     {
@@ -433,16 +435,25 @@ namespace App.Migration
                     }
                     finally
                     {
-                        // The incoming stream is closed here even when the copy failed. From this
-                        // point the only usable content is the temp file, and the caller gets a
-                        // new memory stream rather than the stream it passed in.
-                        stream.Close();
+                        // The incoming stream is closed here only when the copy succeeded. From
+                        // this point the only usable content is the temp file, and the caller gets
+                        // a new memory stream rather than the stream it passed in.
+                        if (copied)
+                        {
+                            stream.Close();
+                        }
                         if (fileStream != null)
                         {
                             fileStream.Close();
                             fileStream.Dispose();
                             fileStream = null;
                         }
+                    }
+                    if (!copied)
+                    {
+                        stream.Position = 0L;
+                        new FileInfo(tempPath).Delete();
+                        return stream;
                     }
                     try
                     {
