@@ -201,7 +201,7 @@ namespace App.Migration
                             foreach (string columnName in columnNames)
                             {
                                 this.FindReferenceColumn(columnName.Trim());
-                                this.ReadReferenceValue(document, columnName);
+                                this.ReadReferenceValue(document, columnName.Trim());
                                 // The first column that fails to resolve reports error -700,
                                 // updates progress, writes the report and stops the loop. Later
                                 // columns are not examined.
@@ -328,7 +328,7 @@ namespace App.Migration
                     }
                     // Upload preparation must happen before the stream is processed.
                     this.targetFile.PrepareUpload();
-                    this.ProcessStream(content, this.targetFile, targetName);
+                    this.ProcessStream(buffer, this.targetFile, targetName);
                 }
             }
             catch (Exception ex)
