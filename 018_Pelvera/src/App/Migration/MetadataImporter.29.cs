@@ -308,14 +308,14 @@ namespace App.Migration
                                             catch (Exception ex)
                                             {
                                                 // An exception in the check or the lookups is logged
-                                                // with siteName. Execution then falls through to the
-                                                // publish block below, using whatever values were
-                                                // set before the exception.
+                                                // with siteName. The workflow is then skipped and
+                                                // nothing is published for it.
                                                 ExportLogger.eWkNW().WriteToLog(Strings.bhs(), Strings.bsp(), new object[]
                                                 {
                                                     siteName,
                                                     ex.Message
                                                 });
+                                                continue;
                                             }
                                             try
                                             {
