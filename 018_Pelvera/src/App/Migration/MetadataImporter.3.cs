@@ -286,7 +286,7 @@ namespace App.Migration
             {
                 ApplyContentType();
             }
-            if (approvalDetail == string.Empty)
+            if (approvalDetail == string.Empty && ColumnMappingTemplate != null)
             {
                 string approvalKey = string.Empty;
                 switch (ColumnMappingTemplate.MetadataSettings.FileContentApprovalStatus)
