@@ -124,6 +124,7 @@ namespace App.Migration
             catch (Exception ex)
             {
                 ExportLogger.Instance().WriteToLog(Strings.WorkflowLogCategory(), Strings.SiteWorkflowSubModule(), ex.Message);
+                errorMessage = ex.Message;
             }
             // This is null when the manager is not connected or when an error happens before the
             // list is created. If an error happens partway through the loop, it holds the
