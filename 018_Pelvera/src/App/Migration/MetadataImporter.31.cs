@@ -9,7 +9,7 @@ namespace App.Migration
     /// <summary>
     /// Used to export the details workflow details
     /// </summary>
-    public class MetadataImporter : RemoteRequestBase, Contracts.IExportHost
+    public partial class MetadataImporter : RemoteRequestBase, Contracts.IExportHost
     {
     public System.Collections.Generic.List<WorkflowDetails> GetWorkflows(string listName, out string templateId)
     {
