@@ -57,7 +57,7 @@ namespace App.Migration
 				try
 				{
 					// The cast assumes this collector is only fed item results; any other result
-					// type throws and is swallowed by the catch below.
+					// type throws and is logged by the catch below.
 					AuthModels.ItemCollectionResult allItemsCollectionResult = (AuthModels.ItemCollectionResult) result;
 					if ( destinationList != null )
 					{
@@ -70,6 +70,7 @@ namespace App.Migration
 				}
 				catch ( Exception ex )
 				{
+					Logging.ExportLogger.GetInstance ( ).WriteToLog ( "Pelvera.XPlica.Exporting.SPListItemInformationCollector.ExportRequest.OnCollect", "Caught an exception while exporting item content", ex.Message );
 				}
 			}
 		}
