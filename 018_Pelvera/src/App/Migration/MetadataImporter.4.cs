@@ -103,9 +103,9 @@ skippedCount++;WriteResult();progress+=progressStep;
 UpdateProgress();return false;case
 Pelvera.XPlica.Exporting.Model.FileOptions.CheckedOutUserOptions.Overwrite:if(!RunUploadStep(file)){resultCode=-3;resultMessage=Strings.OverwriteFailedMessage();targetUrl=
 file.GetUrl();targetName=file.
-GetName();progress+=progressStep;
-// Unlike the other failure exits, this one and the check-in failure below do not call WriteResult;
-// only progress is advanced.
+GetName();WriteResult();progress+=progressStep;
+// Like the other failure exits, this one and the check-in failure below write the result and
+// advance progress.
 UpdateProgress();isListRuleActive=
 true;return false;}file.ResetStatus();resultCode=3;resultMessage=Strings.CheckedOutOverwrittenMessage();
 // These success codes (3 here, 1 for check-in) ignore suppressResult and keep actionCode and
@@ -114,7 +114,7 @@ break;case
 Pelvera.XPlica.Exporting.Model.FileOptions.CheckedOutUserOptions.CheckIn:if
 (!RunCheckInStep(file)){resultCode=-4;resultMessage=Strings.CheckInFailedMessage();targetUrl=
 file.GetUrl();targetName=file.
-GetName();progress+=progressStep;
+GetName();WriteResult();progress+=progressStep;
 // A check-in failure uses its own code -4 so it can be told apart from overwrite failures (-3).
 UpdateProgress();isListRuleActive=
 true;return false;}file.ResetStatus();resultCode=1;resultMessage=Strings.UpdatedMessage();
