@@ -182,9 +182,8 @@ namespace App.Migration
 
         private void MigrateSourceViews()
         {
-            // destinationView is declared outside the loop and is never reset for each view. Once
-            // one view has copied, a later view that throws before CopyView still sees the earlier
-            // non-null value in the finally block.
+            // destinationView is declared outside the loop and is reset at the start of each view,
+            // so a view that throws before CopyView sees null in the finally block.
             SPView destinationView = null;
             // viewError is shared by every view and passed by ref to ViewUpdater.CopyView. Once it
             // is non-empty, later converted views are also reported as failed unless CopyView
@@ -206,6 +205,7 @@ namespace App.Migration
                     {
                         source = sourceView.GetUrl();
                         source2 = string.Empty;
+                        destinationView = null;
                         try
                         {
                             mappedItemsCount++;
@@ -371,9 +371,12 @@ namespace App.Migration
                         toSourceContext = SiteSettings.GetFullUrl();
                         source = pair.Value.GetUrl();
 
-                        // This Replace has no root check, so when the target web is the root,
-                        // every separator in the path is removed.
-                        source = source.Replace(SiteSettings.GetWebRelativeUrl(), "");
+                        // The replace only happens when the target web is not the root, so the
+                        // separators in the path are kept.
+                        if (!String.Equals(SiteSettings.GetWebRelativeUrl(), Strings.UrlSeparator()))
+                        {
+                            source = source.Replace(SiteSettings.GetWebRelativeUrl(), "");
+                        }
                         if (source.StartsWith(Strings.UrlSeparator()))
                             toPath = SiteSettings.GetSPWeb().GetUrl() + source;
                         else
@@ -432,9 +435,10 @@ namespace App.Migration
                         sourceUrl = pair.Key.GetUrl();
                         isMappedView = false;
                         // isSuccess is reset for each view so that one failed overwrite does not
-                        // mark the rest as failed. errorMessage is not reset, so the ViewUpdater
-                        // calls receive whatever earlier text it holds.
+                        // mark the rest as failed. errorMessage is reset too, so the ViewUpdater
+                        // calls start with empty text.
                         isSuccess = true;
+                        errorMessage = string.Empty;
                         try
                         {
                             mappedItemsCount++;
@@ -471,6 +475,10 @@ namespace App.Migration
                                 {
                                     ViewUpdater.OverwriteView(SiteSettings.GetFullUrl(), source, ref errorMessage);
                                 }
+                                if (!string.IsNullOrEmpty(errorMessage))
+                                {
+                                    isSuccess = false;
+                                }
                             }
                             else
                             {
@@ -493,13 +501,13 @@ namespace App.Migration
                         }
                         finally
                         {
-                            // On the ViewUpdater path, a non-empty errorMessage does not set
-                            // isSuccess to false. Only a thrown exception makes the row report as
+                            // On the ViewUpdater path, a non-empty errorMessage sets isSuccess to
+                            // false, as does a thrown exception; either makes the row report as
                             // not overwritten.
                             if (isSuccess)
                             {
                                 sourceUrl = destination.GetUrl();
-                                if (!String.Equals(FieldMappingSource.GetWebRelativeUrl(), Strings.UrlSeparator()))
+                                if (!String.Equals(SiteSettings.GetWebRelativeUrl(), Strings.UrlSeparator()))
                                 {
                                     sourceUrl = sourceUrl.Replace(SiteSettings.GetWebRelativeUrl(), "");
                                 }
@@ -575,7 +583,7 @@ namespace App.Migration
                                 {
                                     if (string.Compare(destinationColumn.GetInternalName(), mapping.Destination, StringComparison.InvariantCultureIgnoreCase) == 0)
                                     {
-                                        destinationName = mapping.Destination;
+                                        destinationName = matcher.Column.GetInternalName();
                                     }
                                 }
                             }
