@@ -163,7 +163,7 @@ namespace App.Migration
                 // "Contribute,Edit" maps a source "read" binding to two target roles. Split does
                 // not trim, so in "Read, View" the second name is " View" and it matches only a
                 // name with a leading space.
-                foreach (MappingPermissions mapper in headerDetails.PermissionsMapping.PermissionsList)
+                foreach (MappingPermissions mapper in (headerDetails != null && headerDetails.PermissionsMapping != null ? headerDetails.PermissionsMapping.PermissionsList : null) ?? new List<MappingPermissions>())
                 {
                     string[] sourceValues = mapper.Source.Split(',');
                     foreach (string sValue in sourceValues)
@@ -616,7 +616,7 @@ namespace App.Migration
                     SetItemProperty(targetItem, Strings.FolderMarker());
 
                     // Batch mode is turned on only for site versions newer than the on-premises
-                    // family. It is switched off again in the success branch of finally.
+                    // family. It is switched off again in finally.
                     if (targetItem.GetSite().GetVersion().GetFamily() > SPVersionFamily.OnPremises)
                     {
                         targetItem.GetSite().RequestManager.SetBatchMode(true);
@@ -666,6 +666,8 @@ namespace App.Migration
             }
             finally
             {
+              try
+              {
                 if (!skipped)
                 {
                     if (!success)
@@ -769,7 +771,10 @@ namespace App.Migration
                         }
 
                         if (batchModeEnabled)
+                        {
                             targetItem.GetSite().RequestManager.SetBatchMode(false);
+                            batchModeEnabled = false;
+                        }
 
                         // As in item processing, the details suffix is added only when message
                         // holds text.
@@ -779,6 +784,12 @@ namespace App.Migration
                         NextStep();
                     }
                 }
+              }
+              finally
+              {
+                if (batchModeEnabled)
+                    targetItem.GetSite().RequestManager.SetBatchMode(false);
+              }
             }
         }
     }
