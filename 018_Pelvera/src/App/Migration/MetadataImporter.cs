@@ -146,8 +146,8 @@ namespace App.Migration
                             // dtUserName must not change.
                             strUserNameValue = tempRow[1].ToString();
                             domainName = tempRow[3].ToString();
-                            // iUserId is a field that is not cleared on a lookup miss. A value
-                            // from an earlier item can still choose the domain branch below.
+                            // iUserId is a field that is not cleared on a lookup miss. The domain
+                            // branch below uses only the domain found for this item.
                             iUserId = domainName;
                             // The result of TryParse is ignored. On failure, iDateTime becomes
                             // DateTime.MinValue.
@@ -168,9 +168,9 @@ namespace App.Migration
                         strUserNameValue = dtDefault.ToString();
                     }
 
-                    if (!string.IsNullOrEmpty(iUserId))
+                    if (!string.IsNullOrEmpty(domainName))
                     {
-                        itemRuleValue = itemRuleValue.Replace(Strings.UserNameToken(), Strings.FilterPrefix() + strUserNameValue + Strings.DomainNameSeparator() + iUserId);
+                        itemRuleValue = itemRuleValue.Replace(Strings.UserNameToken(), Strings.FilterPrefix() + strUserNameValue + Strings.DomainNameSeparator() + domainName);
                     }
                     else
                     {
@@ -312,9 +312,9 @@ namespace App.Migration
                         strUserNameValue = dtDefault.ToString();
                     }
 
-                    if (!string.IsNullOrEmpty(iUserId))
+                    if (!string.IsNullOrEmpty(domainName))
                     {
-                        itemRuleValue = itemRuleValue.Replace(Strings.UserNameToken(), Strings.FilterPrefix() + strUserNameValue + Strings.DomainNameSeparator() + iUserId);
+                        itemRuleValue = itemRuleValue.Replace(Strings.UserNameToken(), Strings.FilterPrefix() + strUserNameValue + Strings.DomainNameSeparator() + domainName);
                     }
                     else
                     {
