@@ -1204,6 +1204,23 @@ public partial class MetadataImporter : RemoteRequestBase, Contracts.IExportHost
 				}
 				else if (contentMigration != null && !contentMigration.Succeeded)
 				{
+					// Workflows paused or disabled before the copy are restored on failure too.
+					if (config.SharePointContentOptions.WorkflowOption == Pelvera.XPlica.Exporting.Model.SPContentOptions.WorkflowSettings.Migrate)
+					{
+						if (destinationList.GetWeb().GetServerVersion().GetFamily() > SPVersionFamily.SharePoint2007)
+						{
+							RestoreActiveWorkflows();
+						}
+						else if (destinationList.GetWeb().GetServerVersion().GetFamily() == SPVersionFamily.SharePoint2007 && destinationClient != null && destinationClient.IsConnected)
+						{
+							string resumeError = destinationClient.ResumeWorkflows(pausedWorkflows, destinationList.GetTitle());
+							pausedWorkflows = new List<string>();
+							if (resumeError != string.Empty)
+							{
+								ExportLogger.Instance().WriteToLog(Strings.LogSource(), Strings.LogError(), Strings.FormatResumeWorkflowsError(), resumeError);
+							}
+						}
+					}
 					resultMessage = Strings.MessageItemsMigrationFailed();
 					resultDetails = contentMigration.ErrorText;
 					sourceName = "";
