@@ -385,6 +385,7 @@ namespace App.Migration
             catch (Exception ex)
             {
                 ExportLogger.GetInstance().WriteToLog(Strings.ModuleName(), Strings.MigrateUserGroupContext(), ex.Message);
+                result = false;
             }
             return result;
         }
@@ -672,14 +673,16 @@ namespace App.Migration
             try
             {
                 // context is set only when the destination server version is at least 2. Below
-                // that, context.Web throws here, and the outer catch logs the exception.
+                // that, the web's role collections are not loaded.
                 if (ExportConfig.PermissionSettings.migrateUserAndUserGroups != SPPermissionSettings.PermissionOption.DoNotMigrate)
                 {
-
-                    Web web = context.Web;
-                    context.Load<RoleAssignmentCollection>(web.RoleAssignments);
-                    context.Load<RoleDefinitionCollection>(web.RoleDefinitions);
-                    context.ExecuteQuery();
+                    if (context != null)
+                    {
+                        Web web = context.Web;
+                        context.Load<RoleAssignmentCollection>(web.RoleAssignments);
+                        context.Load<RoleDefinitionCollection>(web.RoleDefinitions);
+                        context.ExecuteQuery();
+                    }
                     error = string.Empty;
                     string mappedAccount = string.Empty;
                     // The status starts as NOT_SET, so if no resolver sets it, the stripped login
@@ -746,7 +749,7 @@ namespace App.Migration
 
                     // Bindings are gathered first and assigned in a single call. Hidden target
                     // roles are left out.
-                    RoleDefinitionBindingCollection bindings = new RoleDefinitionBindingCollection(context);
+                    RoleDefinitionBindingCollection bindings = context != null ? new RoleDefinitionBindingCollection(context) : null;
                     bool noRoles = true;
                     foreach (var removedRole in removedRoles)
                     {
@@ -761,9 +764,8 @@ namespace App.Migration
                         foreach (PermissionEntry role in user.GetRoles())
                         {
                             PermissionEntry targetRole = ItemLookup.GetRoleManager().FindByName(role.GetName());
-                            // targetRole is not checked for null, so a role name that does not
-                            // exist on the destination throws here.
-                            if (!targetRole.IsHidden())
+                            // A role name that does not exist on the destination is skipped.
+                            if (targetRole != null && !targetRole.IsHidden())
                             {
                                 bindings.Add(context.Web.RoleDefinitions.GetByName(role.GetName()));
                                 noRoles = false;
