@@ -17,8 +17,8 @@ namespace App.Migration
 			// failure after line 42 returns the details gathered so far.
 			List<WorkflowDetails> list = null;
 			WorkflowDetails workflowDetails = null;
-			// The out value is set to empty here and never changed afterwards; errors reach only
-			// the log.
+			// The out value is set to empty here and receives the error message if a round trip
+			// fails.
 			e = string.Empty;
 			try
 			{
@@ -121,6 +121,7 @@ namespace App.Migration
 				// Any failure in any round trip ends the whole read here; only the exception
 				// message is logged, not the stack trace.
 				ExportLogger.GetInstance().WriteToLog(Strings.GetLogSource(), Strings.GetWorkflowDetailsError(), ex.Message);
+				e = ex.Message;
 			}
 			return list;
 		}
