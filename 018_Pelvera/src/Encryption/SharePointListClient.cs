@@ -446,9 +446,10 @@ namespace Encryption
 			}
 			catch (Exception exception)
 			{
-				// A thrown exception is only logged here. The message is still empty, so the
-				// result below is true.
+				// A thrown exception is logged and its message kept, so the result below is
+				// false.
 				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ί(), exception.Message);
+				ex = exception.Message;
 			}
 
 			// The service reports failure by returning a non-empty message instead of throwing.
@@ -862,7 +863,7 @@ namespace Encryption
 			bool result = false;
 			try
 			{
-				// Exceptions are logged only; the message checked below is never set from them.
+				// Exceptions are logged and their message is checked below.
 				if (atr.RxXYXZ() == 15 && metaUpdaterService15 != null)
 					metaUpdaterService15.AddItem(listGuidOrName, contentTypeGuid, docType, fileName);
 				else if (atr.RxXYXZ() == 14 && atm != null)
@@ -873,6 +874,7 @@ namespace Encryption
 			catch (Exception ex)
 			{
 				ExportLogger.eWkNW().WriteToLog(Strings.ªώ(), Strings.ω(), ex.Message);
+				webServiceExceptionMessage = ex.Message;
 			}
 
 			if (webServiceExceptionMessage != null && webServiceExceptionMessage != string.Empty)
