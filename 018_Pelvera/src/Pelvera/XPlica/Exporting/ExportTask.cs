@@ -883,11 +883,6 @@ namespace Pelvera.XPlica.Exporting
             }
             finally
             {
-                if ((!selected) && (exportOptions.ItemMetadataRules.Count == 1))
-                {
-                    selected = true;
-                }
-
                 newRow = null;
             }
 
