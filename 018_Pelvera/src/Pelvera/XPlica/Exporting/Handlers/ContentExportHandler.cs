@@ -1332,6 +1332,7 @@ namespace Pelvera.XPlica.Exporting.Handlers
                         {
                             string tviewurl = tview.Url;
                             string tempactualstatus = string.Empty;
+                            view = null;
                             try
                             {
                                 SPviewstotal += 1;
@@ -1518,6 +1519,7 @@ namespace Pelvera.XPlica.Exporting.Handlers
                         // sucess is reset for each view, so one failure does not mark the later
                         // views as failed.
                         sucess = true;
+                        errormessage = string.Empty;
 
                         try
                         {
@@ -1557,6 +1559,10 @@ namespace Pelvera.XPlica.Exporting.Handlers
                                 else
                                 {
                                     Helper.ModifyExistingView(_targetWeb.AbsoluteUrl, tempSPView, ref errormessage);
+                                }
+                                if (!string.IsNullOrEmpty(errormessage))
+                                {
+                                    sucess = false;
                                 }
                             }
                             else
