@@ -201,7 +201,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 					if (currentSPList.ParentWeb.Version.Family == SPVersionFamily.SP2003 && currentSPList.ServerTemplate != 101)
 					{
 						itemModifiedRulesXML = String.Empty;
-						isFolderRuleMigratedAsXML = false;
+						isRuleMigratedAsXML = false;
 					}
 				}
 				try
@@ -255,7 +255,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 				{
 					// Source and destination content-type objects are rebuilt before the loop. The
 					// destination object must be in place before any list is checked, because
-					// later code reads gCTMigrationDao without a null check.
+					// later code reads gCTMigrationDao.
 					LoadContentTypeSettings(sourceWeb, SharePointEnvironment.SourceSharePoint);
 					LoadContentTypeSettings(destWeb, SharePointEnvironment.DestinationSharePoint);
 					foreach (SPList sourceList in sourceWeb.Lists)
@@ -371,7 +371,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 									SetMigrationSettings(exportData, gCTMigrationDao, true);
 									if (MigrationConfiguration.SrcApplyContentTypes)
 									{
-										if (gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family >= SPVersionFamily.SP2007)
+										if (gCTMigrationDao != null && gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family >= SPVersionFamily.SP2007)
 										{
 											if (contentTypeOption && currentSPList.ContentTypes.Count > 0)
 											{
@@ -484,7 +484,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 								// Build the list of content type names to create on the
 								// destination. Folder types are recognised by the folder ID
 								// prefix, and types without a parent are left out.
-								if (gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family >= SPVersionFamily.SP2007)
+								if (gCTMigrationDao != null && gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family >= SPVersionFamily.SP2007)
 								{
 									if (currentListSettings.MetadataSettings.FileContentTypeOption != ContentTypeOptions.Default || currentListSettings.MetadataSettings.FolderContentTypeOption != ContentTypeOptions.Default)
 									{
@@ -555,7 +555,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 										}
 									}
 								}
-								else if (!gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family > SPVersionFamily.SP2003 && (currentListSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.IncludeTheOriginalFolder || currentListSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.IncludeTheOriginalFolder) && currentSPList.ContentTypes.Count > 2)
+								else if (gCTMigrationDao != null && !gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family > SPVersionFamily.SP2003 && (currentListSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.IncludeTheOriginalFolder || currentListSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.IncludeTheOriginalFolder) && currentSPList.ContentTypes.Count > 2)
 								{
 									errorRow = -1;
 									sourceItemRefAbsoluteUrl = currentSPList.AbsoluteUrl;
@@ -724,7 +724,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 										SetMigrationSettings(exportData, gCTMigrationDao, true);
 										flag = false;
 									}
-									if (gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family >= SPVersionFamily.SP2007 && !sPListTypeExclusionList.Contains(currentSPList.ServerTemplate))
+									if (gCTMigrationDao != null && gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family >= SPVersionFamily.SP2007 && !sPListTypeExclusionList.Contains(currentSPList.ServerTemplate))
 									{
 										if (currentListSettings.MetadataSettings.FileContentTypeOption != ContentTypeOptions.Default || currentListSettings.MetadataSettings.FolderContentTypeOption != ContentTypeOptions.Default)
 										{
@@ -787,7 +787,7 @@ namespace Pelvera.XPlica.Exporting.Migration
 											}
 										}
 									}
-									else if (!gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family > SPVersionFamily.SP2003 && (currentListSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.IncludeTheOriginalFolder || currentListSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.IncludeTheOriginalFolder) && currentSPList.ContentTypes.Count > 2)
+									else if (gCTMigrationDao != null && !gCTMigrationDao.isContentTypeEnabled && currentSPList.ParentWeb.Version.Family > SPVersionFamily.SP2003 && (currentListSettings.MetadataSettings.FileContentTypeOption == ContentTypeOptions.IncludeTheOriginalFolder || currentListSettings.MetadataSettings.FolderContentTypeOption == ContentTypeOptions.IncludeTheOriginalFolder) && currentSPList.ContentTypes.Count > 2)
 									{
 										errorRow = -1;
 										sourceItemRefAbsoluteUrl = currentSPList.AbsoluteUrl;
