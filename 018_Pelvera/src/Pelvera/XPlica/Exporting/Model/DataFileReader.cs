@@ -398,6 +398,10 @@ namespace Pelvera.XPlica.Exporting.Model
                     }
                 }
             }
+            if (isError)
+            {
+                throw new Exception(errorMessage);
+            }
             // This block runs for every startIndex, including 0. For startIndex 0, the table
             // loaded above is replaced here by a read at index 1. It needs ContentTable to be
             // non-null before Rows.Clear is called.
