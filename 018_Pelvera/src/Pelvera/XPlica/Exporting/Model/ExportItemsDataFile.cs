@@ -366,9 +366,10 @@ namespace Pelvera.XPlica.Exporting.Model
             }
             catch (Exception ex)
             {
-                // Save never throws. Any failure, including a missing FileName, only goes to the
-                // error log.
+                // Any failure, including a missing FileName, is written to the error log and then
+                // passed on to the caller.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaListManagement15.ExportActivity.ModuleName, XPlicaListManagement15.ExportActivity.Save , ex.Message);
+                throw;
             }
         }
 
