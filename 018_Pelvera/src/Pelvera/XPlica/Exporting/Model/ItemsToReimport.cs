@@ -472,9 +472,9 @@ namespace Pelvera.XPlica.Exporting.Model
                                 // remaining. Nothing clamps the remainder, so it can go negative.
                                 totalProcessedFiles = totalNoOfTransferLimitFiles + totalTrailingFiles + totalUpToVersion10Files;
                                 remainingFiles = totalNoOfFiles + totalNoOfFilesInPum + totalNoOfFilesInDMM - totalProcessedFiles;
-                                differenceOfFilesInCM = totalNoOfFiles - (trailingFilesInDMM + upToVersion10FilesInDMM + seqFilesInDMM);
+                                differenceOfFilesInCM = totalNoOfFiles - (trailingFilesInCM + upToVersion10FilesInCM + seqFilesInCM);
                                 differenceOfFilesInPum = totalNoOfFilesInPum - (trailingFilesInPum + upToVersion10FilesInPum + seqFilesInPum);
-                                differenceOfFilesInDMM = totalNoOfFilesInDMM - (trailingFilesInCM + upToVersion10FilesInCM + seqFilesInCM);
+                                differenceOfFilesInDMM = totalNoOfFilesInDMM - (trailingFilesInDMM + upToVersion10FilesInDMM + seqFilesInDMM);
 
                                 // A row is kept only when some sequential-count files exist or the
                                 // remainder is non-zero. A negative remainder also counts as
