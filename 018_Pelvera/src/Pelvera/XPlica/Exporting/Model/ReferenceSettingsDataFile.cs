@@ -134,6 +134,7 @@ namespace Pelvera.XPlica.Exporting.Model
                 this._dataTable = this._dataSet.Tables[0];
                 //ID Content will not be incremented after load a .xml file ex) Content.xml !!
                 _dataTable.Columns[br.vo()].AutoIncrement = false;
+                _isDataRead = true;
             }
             return (true);
         }
