@@ -615,10 +615,9 @@ namespace Pelvera.XPlica.Exporting.ProcessExecution.ExportingProcess
                                     int iValueCount = 0;
                                     // The text before the first AND operator is the leading part
                                     // of the display rule. IndexOf returns -1 when no AND operator
-                                    // is present, and Substring then throws, which sends control
-                                    // to the catch.
+                                    // is present, and the leading part is then empty.
                                     int iValueCheck = objRule.DisplayRule.IndexOf(Constants.WhereClauseAndOperator);
-                                    string Displayrulevalue = objRule.DisplayRule.Substring(0, iValueCheck);
+                                    string Displayrulevalue = iValueCheck >= 0 ? objRule.DisplayRule.Substring(0, iValueCheck) : string.Empty;
                                     // The prefix is taken up to and including the first '<'. Each
                                     // value is then added with the operator and the value in
                                     // single quotes.
@@ -726,6 +725,7 @@ namespace Pelvera.XPlica.Exporting.ProcessExecution.ExportingProcess
                     // current segment or, when its internal rule is not found there, starts a new
                     // node group.
                     string[] values = strWhereClause.Split(WhereClauseHelper.GetIndividualFieldSeparators(), StringSplitOptions.RemoveEmptyEntries);
+                    objNodes = new List<ExpressionNode>();
 
                     foreach (MigrationRules objRule in objMigrationRules)
                     {
@@ -738,9 +738,8 @@ namespace Pelvera.XPlica.Exporting.ProcessExecution.ExportingProcess
                         else
                         {
                             iIndex = iIndex + 1;
-                            // objNodes is replaced, not added to, when a new segment starts, so
-                            // only the group just finished plus the final group survive.
-                            objNodes = new List<ExpressionNode>();
+                            // The group just finished is added to objNodes when a new segment
+                            // starts, so every group is kept.
                             objNodes.Add(objExpressionNode);
                             objLeafNode = null;
                             objExpressionNode = null;
@@ -752,10 +751,14 @@ namespace Pelvera.XPlica.Exporting.ProcessExecution.ExportingProcess
                         objNodes.Add(objExpressionNode);
                     }
 
-                    // Only the first two groups are ORed together; any further groups are dropped.
+                    // All groups are ORed together.
                     if (objNodes.Count > 1)
                     {
-                        objExpressionNode = ExpressionNode.Or(objNodes[0], objNodes[1]);
+                        objExpressionNode = objNodes[0];
+                        for (int iNodeIndex = 1; iNodeIndex < objNodes.Count; iNodeIndex++)
+                        {
+                            objExpressionNode = ExpressionNode.Or(objExpressionNode, objNodes[iNodeIndex]);
+                        }
                         strFilter = Constants.ParanthesisStart + objExpressionNode.ToFilterString() + Constants.ParanthesisEnd;
                     }
                     else
@@ -872,8 +875,8 @@ namespace Pelvera.XPlica.Exporting.ProcessExecution.ExportingProcess
                         //From & To DateTime objects 
                         GetDateRangeDetails(DateRangeEnum.ChangedOnYesterday, out toDate, out fromdate);
                         //Creation of DateRange object
-                        objLeafNode = LeafNode.GtOrEq(strFieldname, Constants.DateTimeStringDataType, fromdate.ToString(Constants.CreateDateTimeFormat.Trim()));
-                        strFilter = Constants.ParanthesisStart + objLeafNode.ToFilterString() + Constants.ParanthesisEnd;
+                        objExpressionNode = AndGroup.And(LeafNode.Leq(strFieldname, Constants.DateTimeStringDataType, toDate.ToString(Constants.CreateDateTimeFormat.Trim())), LeafNode.GtOrEq(strFieldname, Constants.DateTimeStringDataType, fromdate.ToString(Constants.CreateDateTimeFormat.Trim())));
+                        strFilter = Constants.ParanthesisStart + objExpressionNode.ToFilterString() + Constants.ParanthesisEnd;
                     }
                     else if (string.Equals(strOperator, Constants.CurrentUserIndividualFilter, StringComparison.InvariantCultureIgnoreCase) ||
                         string.Equals(strOperator, Constants.CurrentUserIndividualFilter, StringComparison.InvariantCultureIgnoreCase) ||
