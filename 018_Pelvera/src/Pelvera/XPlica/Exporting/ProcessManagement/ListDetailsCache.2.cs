@@ -356,16 +356,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         // When a linked site column's internal name differs from
                                         // the source field's, the destination field is found by
-                                        // the value's FieldType. The source internal name is then
+                                        // the value's InternalName. The source internal name is then
                                         // written into the given attribute so that the names line
                                         // up. The fields are re-synced only if at least one field
                                         // was updated.
                                         if (!string.Equals(KeyPair.Key.InternalName, KeyPair.Value.InternalName, StringComparison.InvariantCultureIgnoreCase))
                                         {
-                                            // GetExistingField is called with a FieldType rather
-                                            // than a name. If it returns null, the next line
+                                            // GetExistingField is called with the linked site
+                                            // column's internal name. If it returns null, the next line
                                             // throws and the outer catch ends this whole option.
-                                            XPlicaFieldDetails destinationField = _destinationList.Fields.GetExistingField(KeyPair.Value.FieldType);
+                                            XPlicaFieldDetails destinationField = _destinationList.Fields.GetExistingField(KeyPair.Value.InternalName);
                                             destinationField.Details.Attributes[Pelvera.XPlica.Exporting.XPlicaListManagement15.br.agq()].Value = KeyPair.Key.InternalName;
                                             destinationField.UpdateField();
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Pelvera.XPlica.Exporting.XPlicaListManagement15.br.aey(), Pelvera.XPlica.Exporting.XPlicaListManagement15.br.aip(), Pelvera.XPlica.Exporting.XPlicaListManagement15.br.ait() + KeyPair.Key.InternalName + Pelvera.XPlica.Exporting.XPlicaListManagement15.br.agm() + KeyPair.Value.InternalName);
@@ -849,7 +849,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         if (!string.Equals(KeyPair.Key.InternalName, KeyPair.Value.InternalName, StringComparison.InvariantCultureIgnoreCase))
                                         {
-                                            XPlicaFieldDetails destinationField = _destinationList.Fields.GetExistingField(KeyPair.Value.FieldType);
+                                            XPlicaFieldDetails destinationField = _destinationList.Fields.GetExistingField(KeyPair.Value.InternalName);
                                             destinationField.Details.Attributes[Pelvera.XPlica.Exporting.XPlicaListManagement15.br.agq()].Value = KeyPair.Key.InternalName;
                                             destinationField.UpdateField();
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Pelvera.XPlica.Exporting.XPlicaListManagement15.br.aey(), Pelvera.XPlica.Exporting.XPlicaListManagement15.br.aip(), Pelvera.XPlica.Exporting.XPlicaListManagement15.br.ait() + KeyPair.Key.InternalName + Pelvera.XPlica.Exporting.XPlicaListManagement15.br.agm() + KeyPair.Value.InternalName);
