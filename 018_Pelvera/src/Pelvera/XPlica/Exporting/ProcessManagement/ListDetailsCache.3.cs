@@ -349,6 +349,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 #pragma warning restore CS0618 // Type or member is obsolete
                                     var tempCoreDestListPath = _taskRunnerCore._destinationPath;
                                     var tempCoreSrcListPath = _taskRunnerCore._sourcePath;
+                                    try
+                                    {
                                     // The nested run starts with no destination list set on either
                                     // this cache or the task runner; the saved copies are the only
                                     // way back to this list's destination.
@@ -376,6 +378,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         // processed as a lookup target.
                                         _taskRunnerCore._processedLookuplists.Add(remoteList.InternalName);
                                     }
+                                    }
+                                    finally
+                                    {
                                     // The restore must come before the retry, because
                                     // AddFieldSchema and the failure tracking below read these
                                     // fields and would otherwise act on the lookup target list.
@@ -388,6 +393,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 #pragma warning restore CS0618 // Type or member is obsolete
                                     _taskRunnerCore._sourcePath = tempCoreSrcListPath;
                                     _taskRunnerCore._destinationPath = tempCoreDestListPath;
+                                    }
                                     // Second and last attempt. A failure here falls through to the
                                     // normal failure tracking, which also queues the column
                                     // through AddLookupList.
