@@ -90,7 +90,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 if (destinationField != null)
                                 {
                                     // checking whether column datatype is equal
-                                    if (string.Equals(sourceField.ColumnDataType, destinationField.ColumnDataType, StringComparison.InvariantCultureIgnoreCase))
+                                    if (!_siteColumnsList.ContainsKey(sourceField) && string.Equals(sourceField.ColumnDataType, destinationField.ColumnDataType, StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         _siteColumnsList.Add(sourceField, destinationField);
                                     }
