@@ -38,6 +38,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             // switch. Each id is added at most once because of the Contains check, so a
             // destination view matched by several source views is deleted only once.
             List<string> _ExistingViewsToBeDeleted = new List<string>();
+            HashSet<Guid> excludedCaseMappedViews = new HashSet<Guid>();
             try
             {
                 ExportSharePointViewsOptions exportSPViewsOpts = this._taskSettings.Metadata.ExportSharePointViews;
@@ -372,9 +373,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         break;
                     #endregion
                     #region To not the Export view
-                    // For each configured entry, every source view whose title differs from that
-                    // entry is processed. A view whose title equals the entry is skipped for that
-                    // entry only.
+                    // Every source view whose title differs from all configured entries is
+                    // processed once. A view whose title equals any entry is skipped.
                     case ExportSharePointViewsOptions.DoNotExportExcluded:
                         foreach (string strViewID in this._taskSettings.Metadata.Views)
                         {
@@ -388,11 +388,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         // This is an inequality test. sharePointListView stays
                                         // null only when the source has no views or all of them
-                                        // carry the entry's title, and only then is the entry
+                                        // carry an excluded title, and only then is the entry
                                         // reported unavailable.
-                                        if (!string.Equals(sharePointView.Title, strViewID, StringComparison.InvariantCulture))
+                                        if (!this._taskSettings.Metadata.Views.Cast<string>().Any(v => string.Equals(sharePointView.Title, v, StringComparison.InvariantCulture)))
                                         {
                                             sharePointListView = sharePointView;
+                                            if (!excludedCaseMappedViews.Add(sharePointView.Id))
+                                                continue;
                                             destinationView = this.GetAssociateDestinationView(sharePointView);
 
                                             // While mapping, duplicate views are considered. Duplicate views are deleted and the process continues.
@@ -506,6 +508,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // The view is fetched again by id before deletion, not deleted
                                     // through viewToBeDelete.
                                     _destinationList.SharePointViews.GetByViewId(new Guid(dupID)).Delete();
+                                    break;
                                 }
                                 else
                                 {
@@ -538,8 +541,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 bool isColumnExists = true;
                 foreach (SPField destinationField in this._destinationList.Fields)
                 {
-                    // This starts as the destination field's own name. It is replaced by a mapped
-                    // destination name only when internal-name mapping applies and a mapping rule
+                    // This starts as the destination field's own name. It is replaced by the source
+                    // field's name only when internal-name mapping applies and a mapping rule
                     // for this source field targets this destination field.
                     string sourceField = destinationField.Name;
                     if (this._columnMappingSettings != null && this._taskSettings.Lookup.ColumnMappingTemplate != string.Empty)
@@ -559,7 +562,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 {
                                     if (String.Compare(destinationField.Name, targetColumn.Destination, StringComparison.InvariantCultureIgnoreCase) == 0)
                                     {
-                                        sourceField = targetColumn.Destination;
+                                        sourceField = field.Name;
                                     }
                                 }
                             }
