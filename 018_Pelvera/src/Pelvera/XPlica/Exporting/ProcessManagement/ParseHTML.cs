@@ -29,7 +29,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
        
 
-                WebBrowser w = new WebBrowser() {DocumentText = XPlicaListManagement15.br.clu()};
+                using (WebBrowser w = new WebBrowser() {DocumentText = XPlicaListManagement15.br.clu()})
+                {
                 HtmlDocument d = w.Document.OpenNew(true);
                 d.Write((string)html);
                
@@ -50,6 +51,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 // The list is filled locally and assigned once, so a failed parse leaves the
                 // previous result in place.
                 ReturnString= oReturnString;
+                }
         }
     }
 }
