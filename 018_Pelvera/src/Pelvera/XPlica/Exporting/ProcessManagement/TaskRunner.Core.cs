@@ -183,7 +183,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 											if (termReference == null && _x64updater != null && _x64updater.CanUpdateSystemMetadata)
 											{
-												TermDetails[] terms = _x64updater.GetTermsByLabel(field.TaxonomyCore.Web.ApplicationGuid, field.TaxonomyCore.WebURL, term, localeId);
+												TermDetails[] terms = _x64updater.GetTermsByLabel(field.TaxonomyCore.Web.ApplicationGuid, field.TaxonomyCore.WebURL, values, localeId);
 												TermDetails availableTerm = null;
 												if (terms != null && terms.Length > 0)
 												{
