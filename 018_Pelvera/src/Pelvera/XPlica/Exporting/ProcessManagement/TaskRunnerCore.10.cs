@@ -84,9 +84,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					_fileTimeLastModifiedUtc = DateTime.MinValue;
 					_fileTimeCreatedUtc = DateTime.MinValue;
 
-					// The exact runtime type is compared, not assignability, so a subclass of
-					// either interface falls through to the last branch with no stream.
-					if (typeof(ISPFile).Equals(sourceFile.GetType()))
+					// The source is matched by the interface it implements. Any other type falls
+					// through to the last branch with no stream.
+					if (sourceFile is ISPFile)
 					{
 						spDocumentFile = sourceFile as ISPFile;
 
@@ -187,7 +187,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 							ErrorLog.ActiveErrorLogWriter.WriteToLog(ErrorLogTitle, FileStreamExceptionMessage, ex.Message);
 						}
 					}
-					else if (typeof(IListItemFile).Equals(sourceFile.GetType()))
+					else if (sourceFile is IListItemFile)
 					{
 						spListItemFile = sourceFile as IListItemFile;
 
@@ -468,11 +468,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						{
 							try
 							{
-								double value = Convert.ToDouble(_actionSourceFileVersion);
+								Version value = new Version(_actionSourceFileVersion);
 
 								if (!String.IsNullOrEmpty(versionFrom))
 								{
-									double matchedVersion = Convert.ToDouble(versionFrom);
+									Version matchedVersion = new Version(versionFrom);
 
 									isDestinationVersionDifferentCurrentCall = value > matchedVersion;
 								}
@@ -537,7 +537,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 							_actionDestination = destinationFile.URL;
 							_actionDestinationItemName = destinationFile.Name;
 							_actionDestinationBaseURL = _destinationList.URL;
-							if (typeof(IListItemFile).Equals(sourceFile.GetType()))
+							if (sourceFile is IListItemFile)
 							{
 								_actionSource = spListItemFile.ParentFile.URL;
 								_actionSourceBaseURL = this._sourceList.URL;
@@ -559,7 +559,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 							_actionDestination = destinationFile.URL;
 							_actionDestinationItemName = destinationFile.Name;
 							_actionDestinationBaseURL = _destinationList.URL;
-							if (typeof(IListItemFile).Equals(sourceFile.GetType()))
+							if (sourceFile is IListItemFile)
 							{
 								_actionSource = spListItemFile.ParentFile.URL;
 								_actionSourceBaseURL = this._sourceList.URL;
@@ -668,9 +668,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						}
 					}
 
-					// spDocumentFile is null for attachment versions, so this line throws for
-					// them. The outer catch then records an error.
-					UpdateNavigationLink(_sourceList.ParentWeb, _destinationList.ParentWeb, spDocumentFile.URL, destinationFile.URL);
+					// spDocumentFile is null for attachment versions, so the navigation link is
+					// updated only for documents.
+					if (spDocumentFile != null)
+						UpdateNavigationLink(_sourceList.ParentWeb, _destinationList.ParentWeb, spDocumentFile.URL, destinationFile.URL);
 
 					if (_taskSettings.Webparts.webPartAction == ExistingWebpartSettings.Retain && _taskSettings.Webparts.pageWebparts == WebpartOptions.Migrate)
 					{
@@ -811,7 +812,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						}
 					}
 
-					if ((_taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate) && ((int)_sourceList.ParentWeb.Version.VersionFamily > 0))
+					if (spDocumentFile != null && (_taskSettings.PermissionSettings.option != SPPermissionSettings.PermissionOption.DoNotMigrate) && ((int)_sourceList.ParentWeb.Version.VersionFamily > 0))
 					{
 						if ((this.isWebLevelMigration && (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Site || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both)) || (_taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.List || _taskSettings.PermissionSettings.optionType == SPPermissionSettings.PermissionOptionType.Both))
 						{
@@ -936,7 +937,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 			}
 			finally
 			{
-				// The stream is always closed, including on the early returns.
+				// The stream and response are always closed, including on the early returns.
+				if (responseHttps != null)
+				{
+					responseHttps.Close();
+					responseHttps = null;
+				}
 				if (headerVersionStream != null)
 				{
 					headerVersionStream.Close();
