@@ -281,6 +281,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                         if (mappedWorkflowHistoryList != null)
                         {
+                            if (associationNode.Attributes[SRXWFMHelper.ConfigXMLHistoryListGUIDXmlAttribute] == null)
+                            {
+                                associationNode.Attributes.Append(doc.CreateAttribute(SRXWFMHelper.ConfigXMLHistoryListGUIDXmlAttribute));
+                            }
                             associationNode.Attributes[SRXWFMHelper.ConfigXMLHistoryListGUIDXmlAttribute].Value = SRXWFMHelper.ConfigXMLGUIDStart + mappedWorkflowHistoryList.GetListGuid().ToString().ToUpper() + SRXWFMHelper.ConfigXMLGUIDEnd;
                             if ((mappedWorkflowHistoryList.IsInRootWeb() || !isWebLevelMigration)
                                 && !_processedWorkflowHistorylistCollection.Contains(mappedWorkflowHistoryList.GetName())
@@ -313,6 +317,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                             if (mappedWorkflowHistoryList != null)
                             {
+                                if (associationNode.Attributes[SRXWFMHelper.ConfigXMLHistoryListGUIDXmlAttribute] == null)
+                                {
+                                    associationNode.Attributes.Append(doc.CreateAttribute(SRXWFMHelper.ConfigXMLHistoryListGUIDXmlAttribute));
+                                }
                                 associationNode.Attributes[SRXWFMHelper.ConfigXMLHistoryListGUIDXmlAttribute].Value = SRXWFMHelper.ConfigXMLGUIDStart + mappedWorkflowHistoryList.GetListGuid().ToString().ToUpper() +
                                                          SRXWFMHelper.ConfigXMLGUIDEnd;
                             }
