@@ -448,7 +448,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // SOAP faults carry the server's reason in Detail, and that is more useful than
                 // the generic exception message.
-                detailedStatusMessage = ex.Detail.InnerText;
+                detailedStatusMessage = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 isSuccess = false;
             }
             catch (Exception ex)
@@ -1027,6 +1027,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                         catch (Exception viewEx)
                         {
+                            viewAdded = false;
                             DiagnosticsUtilities.GetDefaultDiagnosticsLogWriter().WriteToLog(ExceptionResource.SP_IMPORT_LIST, ExceptionResource.EX_IMPORT_VIEW_CREATE_WCF, viewEx.Message);
                             DetailedMessage = viewEx.Message;
                         }
@@ -1110,7 +1111,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         DestinationName = destinationViewInfo.GetName();
                         ErrorCode = 3;
                         StatusMessage = ExceptionResource.ST_IMP_VIEW_UPDATE_SUCCESS;
-                        cntFailedViews++;
+                        updatedViewsCnt++;
                         UpdateResultEntry();
                     }
                 }
@@ -1135,6 +1136,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         sourceViewInfo = view.Key;
                         destinationViewInfo = view.Value;
                         viewUpdated = true;
+                        errorMessage = string.Empty;
                         try
                         {
                             cntProcessedViews++;
@@ -1148,6 +1150,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             if (IsRomWSAccessible)
                             {
                                 destinationRomList.UpdateView(destinationList.GetUrl(), sourceViewInfo, ref errorMessage);
+                                viewUpdated = string.IsNullOrEmpty(errorMessage);
                             }
                             else
                             {
