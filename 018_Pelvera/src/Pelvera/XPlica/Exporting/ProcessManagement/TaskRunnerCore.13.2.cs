@@ -54,7 +54,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         cs += ff;
                                         NNjy9++;
                                     }
-                                    else
+                                    else if (succeeded)
                                     {
                                         xmw2z = "";
                                         if (useUpdatedMessage)
@@ -195,7 +195,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         cs += ff;
                                         NNjy9++;
                                     }
-                                    else
+                                    else if (succeeded)
                                     {
                                         xmw2z = "";
                                         if (IsRomWSAccessible)
