@@ -221,7 +221,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // itself, while created data comes from the parent item.
                         _fileTimeLastModified = sourceVersion.VersionCreated;
                         _fileCreatedBy = sourceVersion.ListItem.CreatedBy;
-                        _fileModifiedBy = sourceVersion.ListItem.ModifiedBy;
+                        _fileModifiedBy = sourceVersion.CreatedBy;
                         _sourceFileCreatedById = sourceVersion.ListItem.CreatedById;
                         _SourceFileModifiedById = sourceVersion.CreatedById;
                         _fileContentType = sourceVersion.ContentType;
