@@ -320,9 +320,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             NewFolderLastModifiedDate = DateTime.MinValue;
                             break;
                         case SystemDateUpdateOptions.SharePointColumn:
-                            // The folder modified date is taken from LastAccessTime on the folder
+                            // The folder modified date is taken from DateModified on the folder
                             // details.
-                            NewFolderLastModifiedDate = _folderDetails.LastAccessTime;
+                            NewFolderLastModifiedDate = _folderDetails.DateModified;
                             _folderModifiedDateForTree = NewFolderLastModifiedDate;
                             break;
                         case SystemDateUpdateOptions.MetadataFileColumn:
