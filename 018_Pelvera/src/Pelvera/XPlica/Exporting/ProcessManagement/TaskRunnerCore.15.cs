@@ -348,6 +348,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                         {
                                                             WebPartManager _objRoot = new WebPartManager();
                                                             _objRoot.SourceURl = _sourceList.ParentWeb.Url.Trim().TrimEnd('/') + "/" + fileName;
+                                                            _objRoot.TargetList = _destinationList;
                                                             _objRoot.FileWebPartDetails.Add(_boj);
                                                             _rootPageWebparts.Add(_objRoot);
                                                         }
