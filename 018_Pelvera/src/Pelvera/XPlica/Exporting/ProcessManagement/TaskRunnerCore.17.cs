@@ -414,6 +414,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         }
 
 
+                                        try
+                                        {
                                         var uriName = new Uri(item.Url);
                                         var fileResult = destClient.Web.GetFileByServerRelativeUrl(uriName.LocalPath);
 
@@ -444,13 +446,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         {
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaListManagement15.r.fgi(), XPlicaListManagement15.r.fgl(), ex.Message);
                                         }
-
+                                        }
+                                        finally
+                                        {
                                         if (Prevbool || PrevbooL)
                                         {
                                             spUri.EnableVersioning = Prevbool;
                                             spUri.EnableMinorVersions = PrevbooL;
                                             spUri.Update();
                                             destClient.ExecuteQuery();
+                                        }
                                         }
                                     }
                                 }
