@@ -64,7 +64,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             try
             {
                 //To skip duplicate Lookup lists in the source web
-                if (_processedLookuplists != null && _processedLookuplists.Contains(sourceList.GetTitle()))
+                if (sourceList != null && _processedLookuplists != null && _processedLookuplists.Contains(sourceList.GetTitle()))
                     return true;
 
                 _isElligleForListExport = true;
@@ -73,8 +73,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 _actionName = AppResources.StatusListExport;
                 _actionResult = 0;
-                _actionSource = (string)_sourceList.GetLocation();
-                _actionSourceItemName = (string)_sourceList.GetTitle();
+                _actionSource = _sourceList != null ? (string)_sourceList.GetLocation() : "";
+                _actionSourceItemName = _sourceList != null ? (string)_sourceList.GetTitle() : "";
                 _actionDestination = (string)destinationWeb.GetUrl();
                 _actionRemarks = "";
                 _actionInfo = "";
@@ -98,7 +98,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 // In a redo, the list becomes eligible for deletion only if the first re-import
                 // row for this location has this list as its source and a List destination type.
-                if (_isRedo)  //set _isElligleForListDelete = true if the incremental list not created 
+                if (_isRedo && _sourceList != null)  //set _isElligleForListDelete = true if the incremental list not created 
                 {
                     DataRow[] dRows = _taskSettings.GetReimportActivityRow(_sourceList.GetLocation(), _sourceIndex.ToString(), AppResources.GenStringEmpty);
                     if (dRows != null && dRows.Length != 0)
@@ -111,8 +111,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
 
                 // In an incremental run the existing destination list is never deleted, whatever
-                // the replace settings say.
-                if (!_isIncrement)
+                // the replace settings say, nor when the source list is missing.
+                if (!_isIncrement && _sourceList != null)
                 {
                     if ((_isElligleForListDelete && _destinationList != null)                                     // Task Level Delete
                         || (_isSiteLevelMigration && _taskSettings.SiteOptions.ReplaceAvailableList && _destinationList != null)       // For Site level Delete
@@ -139,7 +139,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                 }
 
-                if (_destinationList == null)
+                if (_destinationList == null && _sourceList != null)
                 {
                     _destinationList = GetAssociateDestinationList(destinationWeb, sourceList, isWebCreatedByXPlica);
                 }
@@ -1395,7 +1395,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 // Any exception from the steps above ends up here. It is only logged, and the
                 // method still returns true.
-                ErrorLog.ActiveErrorLogWriter.WriteToLog(AppResources.LogNone, AppResources.LogError, new object[3] { AppResources.listFunctionG2Err, ex.Message, _destinationList.GetTitle() });
+                ErrorLog.ActiveErrorLogWriter.WriteToLog(AppResources.LogNone, AppResources.LogError, new object[3] { AppResources.listFunctionG2Err, ex.Message, _destinationList != null ? _destinationList.GetTitle() : "" });
             }
             finally
             {
