@@ -118,13 +118,14 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         DateTime dateValue = DateTime.MinValue;
                                         // The value is parsed as universal time with the invariant
-                                        // culture. If parsing fails, caml keeps its value from the
-                                        // previous rule and that text may be appended again.
+                                        // culture. If parsing fails, caml is left empty and nothing
+                                        // is appended for this rule.
+                                        caml = string.Empty;
                                         if (DateTime.TryParse(subMMRule.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateValue))
                                         {
                                             // Only the date part goes into the filter, so any time
                                             // of day in the rule value is ignored.
-                                            caml = subMMRule.Relation + Constants.NamebeginTag + subMMRule.InternalName + Constants.CAMLOperatorBeginTag + subMMRule.Operator + Constants.CAMLDateValueBeginTag + dateValue.Date + Constants.CAMLValueEndTag;
+                                            caml = subMMRule.Relation + Constants.NamebeginTag + subMMRule.InternalName + Constants.CAMLOperatorBeginTag + subMMRule.Operator + Constants.CAMLDateValueBeginTag + dateValue.Date.ToString(Constants.CAMLValueFormat, CultureInfo.InvariantCulture) + Constants.CAMLValueEndTag;
                                         }
                                     }
                                     else if (subMMRule.Type == Constants.RenderingColumncontent || subMMRule.Type == Constants.Number)
@@ -208,8 +209,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (Exception ex)
             {
-                // Any exception is only logged; the query fields keep whatever was built before it
-                // was thrown, and isRuleValid keeps its current value.
+                // Any exception is logged; the query fields keep whatever was built before it
+                // was thrown, and isRuleValid is cleared.
+                isRuleValid = false;
                 _documentSetManager.Logger.WriteToLog(Constants.ParseMapping, Constants.ParseMappingRule, ex.Message);
             }
            
@@ -315,9 +317,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     else if (subMMRule.Type == Constants.COLUMNDateTime)
                                     {
                                         DateTime dateValue = DateTime.MinValue;
+                                        caml = string.Empty;
                                         if (DateTime.TryParse(subMMRule.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateValue))
                                         {
-                                            caml = Relation + Constants.NamebeginTag + subMMRule.InternalName + Constants.CAMLOperatorBeginTag + subMMRule.Operator + Constants.CAMLDateValueBeginTag + dateValue.Date + Constants.CAMLValueEndTag;
+                                            caml = Relation + Constants.NamebeginTag + subMMRule.InternalName + Constants.CAMLOperatorBeginTag + subMMRule.Operator + Constants.CAMLDateValueBeginTag + dateValue.Date.ToString(Constants.CAMLValueFormat, CultureInfo.InvariantCulture) + Constants.CAMLValueEndTag;
                                         }
                                     }
                                     else if (subMMRule.Type == Constants.RenderingColumncontent || subMMRule.Type == Constants.Number)
@@ -402,6 +405,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (Exception ex)
             {
+                isRuleValid = false;
                 _documentSetManager.Logger.WriteToLog(Constants.ParseMapping, Constants.ParseMappingRule, ex.Message);
             }
           
