@@ -298,18 +298,14 @@ namespace ListExport
                                     // operator are written.
                                     if (subRule.Operator == ExportStrings.NoValueOperator1() || subRule.Operator == ExportStrings.NoValueOperator2())
                                     {
-                                        // This branch and the other non-contains branches in this
-                                        // method use subRule.Relation directly, so the relation
-                                        // suffix added above is applied only in the contains
-                                        // branches.
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + rule.SubRules.InternalName + ExportStrings.OperatorPrefix() +
+                                        condition = relation + ExportStrings.FieldStart() + rule.SubRules.InternalName + ExportStrings.OperatorPrefix() +
                                               rule.SubRules.Operator;
                                     }
                                     else if (subRule.Operator == ExportStrings.StartsWithOperator())
                                     {
                                         // Starts-with becomes a match against the value followed
                                         // by a wildcard.
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
                                              FieldNameResolver.ValueFormatter.Format(
                                                  subRule.Value + ExportStrings.Wildcard());
                                     }
@@ -317,7 +313,7 @@ namespace ListExport
                                     {
                                         // Ends-with becomes a match against a wildcard followed by
                                         // the value.
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
                                              FieldNameResolver.ValueFormatter.Format(
                                                  ExportStrings.Wildcard() + subRule.Value);
                                     }
@@ -368,7 +364,7 @@ namespace ListExport
                                     {
                                         // Exclusion negates the field start and matches the value
                                         // wrapped in the exclusion prefix and suffix.
-                                        condition = subRule.Relation + ExportStrings.NegatedFieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
+                                        condition = relation + ExportStrings.NegatedFieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
                                           FieldNameResolver.ValueFormatter.Format(
                                                 ExportStrings.ExcludePrefix() + subRule.Value + ExportStrings.ExcludeSuffix());
                                     }
@@ -384,7 +380,7 @@ namespace ListExport
                                         System.DateTime.TryParse(subRule.Value, CultureInfo.InvariantCulture,
                                             DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                             out dateValue);
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
                                               ExportStrings.DateValuePrefix() + dateValue.Date.ToString(CultureInfo.InvariantCulture) + ExportStrings.DateValueSuffix();
                                     }
                                     else if (subRule.Type == ExportStrings.NumberType() || subRule.Type == ExportStrings.NumberType2())
@@ -392,7 +388,7 @@ namespace ListExport
                                         // Number values are written raw, without ValueFormatter,
                                         // so the text the user entered goes straight into the
                                         // condition.
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
                                               ExportStrings.Separator() + subRule.Value;
                                     }
                                     else if (subRule.DisplayName.ToLower() == ExportStrings.FileNameField() && subRule.Type == ExportStrings.TextType())
@@ -404,13 +400,13 @@ namespace ListExport
                                         {
                                             subRule.Value = subRule.Value + ExportStrings.DefaultExtension();
                                         }
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
                                               ExportStrings.Separator() +
                                               FieldNameResolver.ValueFormatter.Format(subRule.Value);
                                     }
                                     else
                                     {
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
                                               ExportStrings.Separator() +
                                               FieldNameResolver.ValueFormatter.Format(subRule.Value);
                                     }
@@ -690,10 +686,9 @@ namespace ListExport
                                     else if (subRule.Type == ExportStrings.BooleanType())
                                     {
                                         // Boolean values are normalized to the on or off flag, and
-                                        // unrecognized text becomes empty. This branch uses
-                                        // subRule.Relation, so the relation suffix is not applied.
+                                        // unrecognized text becomes empty.
                                         string flagValue = NormalizeFlagValue(subRule.Value);
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() +
                                                subRule.Operator + ExportStrings.Separator() +
                                               FieldNameResolver.ValueFormatter.Format(flagValue);
                                     }
