@@ -949,8 +949,8 @@ namespace ListExport
 
         /// <summary>
         /// Writes one column value, choosing a custom format, then a standard format, then
-        /// type-specific handling. Any exception is logged and the value is skipped, which can
-        /// shift later columns in that row.
+        /// type-specific handling. Any exception is logged and an empty value is written, so later
+        /// columns in that row keep their positions.
         /// </summary>
         private void WriteFieldValue(ColumnInfo columnInfo, ColumnDefinition column)
         {
@@ -1072,6 +1072,7 @@ namespace ListExport
             catch (Exception ex)
             {
                 LogProvider.GetLogger().WriteToLog(StringTable.ReadText071(), StringTable.ReadText0412(), ex.Message);
+                metadataWriter.WriteValue("");
             }
         }
     }
