@@ -79,6 +79,56 @@ namespace ListExporter.Tests
         }
 
         [Fact]
+        public void EvaluationLimit_InASubSite_StopsItsSiblingSites()
+        {
+            // A site without lists whose two sub-sites, each with a library, are walked in turn.
+            string parentUrl = site.SiteUrl + "/parent";
+            string owner = StandInSite.Domain + "\\" + StandInSite.Login;
+            Microsoft.SharePoint.Client.StandIn.SiteStore.EnsureWeb(parentUrl, "Parent", owner);
+            foreach (string name in new[] { "a", "b" })
+            {
+                Microsoft.SharePoint.Client.StandIn.SiteStore.EnsureWeb(parentUrl + "/" + name, name, owner);
+                using (var context = new Microsoft.SharePoint.Client.ClientContext(parentUrl + "/" + name))
+                {
+                    context.Credentials = new NetworkCredential(StandInSite.Login, StandInSite.Password, StandInSite.Domain);
+                    context.Web.Lists.Add(new Microsoft.SharePoint.Client.ListCreationInformation { Title = "Reports", TemplateType = 101 });
+                    context.ExecuteQuery();
+                }
+            }
+            string fileUrl = string.Empty;
+            SPWeb parent = site.CreateManager().Connect(parentUrl, ref fileUrl, null);
+            var settings = new TaskSettings();
+            settings.FileOptions.ExportPhysicalFile = true;
+            settings.FolderOptions.CreateRootFolder = true;
+            Directory.CreateDirectory(output);
+            ListExport.ListExporter exporter = CreateExporter(settings, OpenLibrary());
+            Set(exporter, "ZLQ3L", ListExport.StringTable.ReadStringAt2820Len8());
+            exporter.PrepareOutputFolders();
+            Set(exporter, "isReady", true);
+            EvalTypeEnum edition = Product.EvalType;
+            double allowed = EvalRestrictor.MaximumAllowedFilesCount;
+            try
+            {
+                Product.EvalType = EvalTypeEnum.Eval;
+                EvalRestrictor.MaximumAllowedFilesCount = 0;
+
+                typeof(ListExport.ListExporter).GetMethod("ExportListNode", BindingFlags.Instance | BindingFlags.NonPublic)
+                    .Invoke(exporter, new object[] { new __n9571a7e38acef1757c493517.ListNode(parent), output, "", "", "" });
+            }
+            finally
+            {
+                Product.EvalType = edition;
+                EvalRestrictor.MaximumAllowedFilesCount = allowed;
+            }
+
+            // Each walked site gets its folder, named after its url; the walk ends with the first sub-site, whose
+            // library reached the limit.
+            Assert.Equal(ExportResult.InCompleteByEvalLimit, Get(exporter, "fe"));
+            string[] folders = Directory.GetDirectories(output, "*", SearchOption.AllDirectories);
+            Assert.Single(folders, folder => folder.EndsWith("_parent_a") || folder.EndsWith("_parent_b"));
+        }
+
+        [Fact]
         public void LibraryMetadata_IsWrittenToAnXmlFile()
         {
             SPList library = OpenLibrary();
