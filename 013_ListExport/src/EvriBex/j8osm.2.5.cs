@@ -113,10 +113,9 @@ namespace EvriBex
                         {
                             // The Substring removes the root prefix and the one separator
                             // character after it. With a prefix of length 20, the relative path
-                            // starts at index 21. KSsPu must be longer than the prefix, or
-                            // ArgumentOutOfRangeException is raised and caught by the outer
-                            // handler.
-                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1),
+                            // starts at index 21. When KSsPu is no longer than the prefix, the
+                            // relative path is empty.
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
