@@ -75,9 +75,9 @@ namespace ListExport
                         {
                             // The relative path drops the root URL and the one separator after it.
                             // For example, a root URL of 20 characters and an object URL of 35
-                            // leave 14 characters. This needs CurrentUrl to start with the root
-                            // URL, or Substring throws.
-                            ExportItem(CurrentUrl.Substring(this.ExportConfig.GetWeb().GetRootUrl().Length + 1), DestinationPath, ExportSettings.FolderOptions.CreateRootFolder, 1.0D, remoteObject, viewName, false);
+                            // leave 14 characters. When CurrentUrl is no longer than the root URL,
+                            // the relative path is empty.
+                            ExportItem(CurrentUrl.Substring(Math.Min(CurrentUrl.Length, this.ExportConfig.GetWeb().GetRootUrl().Length + 1)), DestinationPath, ExportSettings.FolderOptions.CreateRootFolder, 1.0D, remoteObject, viewName, false);
                         }
                         else
                         {
@@ -471,7 +471,7 @@ namespace ListExport
                         CurrentUrl = objList.GetUrl();
                         if (ShouldExportList(ExportConfig))
                         {
-                            ExportItem(CurrentUrl.Substring(this.ExportConfig.GetWeb().GetRootUrl().Length + 1), DestinationPath, ExportSettings.FolderOptions.CreateRootFolder, 1.0D, remoteObject, viewName, false);
+                            ExportItem(CurrentUrl.Substring(Math.Min(CurrentUrl.Length, this.ExportConfig.GetWeb().GetRootUrl().Length + 1)), DestinationPath, ExportSettings.FolderOptions.CreateRootFolder, 1.0D, remoteObject, viewName, false);
                         }
                         else
                         {
