@@ -50,6 +50,10 @@ namespace ListExport
                             {
                                 A8vZiZ.ButXn(itemValue, false);
                             }
+                            else
+                            {
+                                A8vZiZ.ButXn(itemValue, false);
+                            }
                         }
                         catch (Exception ex)
                         {
@@ -66,6 +70,10 @@ namespace ListExport
                             {
                                 A8vZiZ.ButXn(fieldValue, false);
                             }
+                            else
+                            {
+                                A8vZiZ.ButXn(fieldValue, false);
+                            }
                         }
                     }
                     else
@@ -79,6 +87,10 @@ namespace ListExport
                             A8vZiZ.ButXn(StripAngleBrackets(fieldValue), false);
                         }
                         else if (format.customFormat.Equals(ExportStrings.bvb()))
+                        {
+                            A8vZiZ.ButXn(fieldValue, false);
+                        }
+                        else
                         {
                             A8vZiZ.ButXn(fieldValue, false);
                         }
