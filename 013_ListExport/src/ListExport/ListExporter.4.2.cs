@@ -441,10 +441,9 @@ namespace ListExport
                                 }
                                 nodeListElementItem.InnerText = userValueCollection.TrimStart(new char[] { ';' });
                             }
-                            // The dictionary throws on a duplicate key, so two fields mapping to
-                            // the same destination key abort this file's metadata through the
-                            // catch below.
-                            columnValues.Add(columnDefinition.GetDestinationKey(), nodeListElementItem.InnerText);
+                            // A field whose destination key repeats one of the fixed keys above,
+                            // or another field's key, is skipped within the same version row.
+                            if (!columnValues.ContainsKey(columnDefinition.GetDestinationKey())) columnValues.Add(columnDefinition.GetDestinationKey(), nodeListElementItem.InnerText);
                         }
 
                         FillExportRecord(exportItemInfo.GetContext(), exportItemInfo.GetProperties(), exportItemInfo.GetServerRelativeUrl(), directoryPath, fileFieldMappingCollectionId, columnValues);
@@ -523,9 +522,10 @@ namespace ListExport
                 var months = new[] { "", StringTable.ReadText1132(), StringTable.ReadText1142(), StringTable.ReadText1152(), StringTable.ReadText1162(), StringTable.ReadText1172(), StringTable.ReadText1182(), StringTable.ReadText1192(), StringTable.ReadText1202(), StringTable.ReadText1212(), StringTable.ReadText1222(), StringTable.ReadText1232(), StringTable.ReadText1242() };
                 value = dateTimeSetRow.ToString(StringTable.ReadText1252()) + StringTable.ReadSeparatorText() + months[dateTimeSetRow.Month] + StringTable.ReadSeparatorText() + dateTimeSetRow.ToString(StringTable.ReadText1262()) + StringTable.ReadSeparatorText() + dateTimeSetRow.ToString(StringTable.ReadText1272()) + StringTable.ReadText1282() + dateTimeSetRow.ToString(StringTable.ReadText1292()) + StringTable.ReadText1282() + dateTimeSetRow.ToString(StringTable.ReadText1302()) + StringTable.ReadText1312();
                 // The value is rebuilt as text and parsed again under the list's culture, taken as
-                // UTC. If TryParse fails, the out value becomes DateTime.MinValue.
+                // UTC. When the rebuilt text cannot be parsed, the value parsed above is kept.
                 var cultureInfo = new CultureInfo(exportItemInfo.GetContext().GetCultureName(), false);
-                DateTime.TryParse(value, cultureInfo, DateTimeStyles.AssumeUniversal, out dateTimeSetRow);
+                DateTime parsedLocal;
+                if (DateTime.TryParse(value, cultureInfo, DateTimeStyles.AssumeUniversal, out parsedLocal)) dateTimeSetRow = parsedLocal;
             }
             catch (Exception exception)
             {
