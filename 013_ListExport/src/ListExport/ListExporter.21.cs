@@ -410,7 +410,7 @@ public partial class ListExporter : ExporterBase, ExportContracts.IExportTask, I
                         folderFilterHandler = (ItemHandlerBase)new FileItemExportHandler();
                     }
                     folderFilterHandler.Prepare(owner, ExportConfig, viewElement, listName, targetFolder);
-                    theHandler = new DirectExportHandler(targetHandler);
+                    theHandler = new DirectExportHandler(folderFilterHandler);
                 }
                 else
                 {
@@ -419,7 +419,7 @@ public partial class ListExporter : ExporterBase, ExportContracts.IExportTask, I
                     String folderName = String.Format(a.ExportStrings.acc(), targetFolder, ++folderIndex);
                     ItemHandlerBase itemNotInFolderFilterHandler = (ItemHandlerBase)new FolderExportHandler();
                     itemNotInFolderFilterHandler.Prepare(owner, ExportConfig, viewElement, listName, folderName);
-                    theHandler = new DirectExportHandler(targetHandler);
+                    theHandler = new DirectExportHandler(itemNotInFolderFilterHandler);
                 }
             }
             catch (Exception exp)
