@@ -137,7 +137,7 @@ namespace TaskRunner.SharePoint
                         SearchResultType = SearchResultType.List;
                         break;
                     case SearchResultType.Folder:
-                        SearchResultType = SearchResultType.List;
+                        SearchResultType = SearchResultType.Folder;
                         break;
                     case SearchResultType.Library:
                         SearchResultType = SearchResultType.Library;
