@@ -33,6 +33,24 @@ namespace ListExporter.Tests
             Assert.Equal(folder, loaded.GetTaskLocation());
         }
 
+        // A task saved as a list export keeps its items file beside the settings; saved again as a batch task
+        // (its lists come from the workbook), that file is left over and goes.
+        [Fact]
+        public void TaskSavedAgainAsBatchTask_DropsItsLeftoverItemsFile()
+        {
+            var settings = new TaskSettings();
+            settings.TaskName = "Budget export";
+            settings.SetTaskLocation(folder);
+            settings.SetExportMode(ListExport.StringTable.ReadStringAt2820Len8());
+            Assert.True(settings.Save());
+            Assert.True(File.Exists(settings.GetItemsFilePath()));
+
+            settings.SetExportMode(ListExport.StringTable.ReadStringAt2470Len8());
+
+            Assert.True(settings.Save());
+            Assert.False(File.Exists(settings.GetItemsFilePath()));
+        }
+
         public void Dispose()
         {
             if (Directory.Exists(folder)) Directory.Delete(folder, true);
