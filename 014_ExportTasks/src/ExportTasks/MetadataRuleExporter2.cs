@@ -537,18 +537,17 @@ namespace ExportTasks
 								string aml = string.Empty;
 								if (subRules.Operator == StringTable.DecodeAt12118Len14() || subRules.Operator == StringTable.DecodeAt11904Len22())
 								{
-									// Most folder conditions start from Relation, not text, so a
-									// group marker prefixed to text appears only in the
-									// multi-value and date branches.
-									aml = subRules.Relation + StringTable.DecodeAt1440Len2() + item.SubRules.InternalName + StringTable.DecodeAt5376Len4() + item.SubRules.Operator;
+									// Folder conditions start from text, so a group marker taken
+									// from the rule is carried into them.
+									aml = text + StringTable.DecodeAt1440Len2() + item.SubRules.InternalName + StringTable.DecodeAt5376Len4() + item.SubRules.Operator;
 								}
 								else if (subRules.Operator == StringTable.DecodeAt11046Len22())
 								{
-									aml = subRules.Relation + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(subRules.Value + StringTable.ReadTextGheStroke());
+									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(subRules.Value + StringTable.ReadTextGheStroke());
 								}
 								else if (subRules.Operator == StringTable.DecodeAt10404Len18())
 								{
-									aml = subRules.Relation + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.ReadTextGheStroke() + subRules.Value);
+									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.ReadTextGheStroke() + subRules.Value);
 								}
 								else if (subRules.Operator == StringTable.DecodeAt10140Len8())
 								{
@@ -584,21 +583,20 @@ namespace ExportTasks
 								}
 								else if (subRules.Operator == StringTable.DecodeAt9230Len16())
 								{
-									aml = subRules.Relation + StringTable.DecodeAt8902Len4() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.DecodeAt8858Len6() + subRules.Value + StringTable.DecodeAt8702Len6());
+									aml = text + StringTable.DecodeAt8902Len4() + subRules.InternalName + StringTable.DecodeAt10548Len14() + FormatHelper.StringMatcher.Escape(StringTable.DecodeAt8858Len6() + subRules.Value + StringTable.DecodeAt8702Len6());
 								}
 								else if (subRules.Type == StringTable.ReadText416())
 								{
 									if (DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out var result))
 									{
-										// Here the date is written with the parameterless
-										// ToString, so its format follows the current culture
-										// rather than a fixed pattern.
-										string text3 = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.DecodeAt8368Len4() + result.Date.ToString() + StringTable.DecodeAt8222Len2();
+										// Here the date part is written in the same fixed
+										// format as in the item build.
+										string text3 = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.DecodeAt8368Len4() + result.Date.ToString(StringTable.DecodeAt7452Len20()) + StringTable.DecodeAt8222Len2();
 										aml = text3;
 									}
 									else if (DateTime.TryParse(subRules.Value, out result))
 									{
-										string text3 = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.DecodeAt8368Len4() + result.Date.ToString() + StringTable.DecodeAt8222Len2();
+										string text3 = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.DecodeAt8368Len4() + result.Date.ToString(StringTable.DecodeAt7452Len20()) + StringTable.DecodeAt8222Len2();
 										aml = text3;
 									}
 									else
@@ -611,7 +609,7 @@ namespace ExportTasks
 								}
 								else if (subRules.Type == StringTable.ReadText419() || subRules.Type == StringTable.ReadText420())
 								{
-									aml = subRules.Relation + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + subRules.Value;
+									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + subRules.Value;
 								}
 								else if (subRules.DisplayName.ToLower() == StringTable.DecodeAt2452Len14() && subRules.Type == StringTable.DecodeAt1368Len8())
 								{
@@ -619,11 +617,11 @@ namespace ExportTasks
 									{
 										subRules.Value += StringTable.DecodeAt6248Len4();
 									}
-									aml = subRules.Relation + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(subRules.Value);
+									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(subRules.Value);
 								}
 								else
 								{
-									aml = subRules.Relation + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(subRules.Value);
+									aml = text + StringTable.DecodeAt1440Len2() + subRules.InternalName + StringTable.DecodeAt5376Len4() + subRules.Operator + StringTable.ReadTextYa() + FormatHelper.StringMatcher.Escape(subRules.Value);
 								}
 								if (item.InternalRule.Contains(aml))
 								{
