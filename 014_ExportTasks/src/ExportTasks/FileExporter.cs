@@ -352,7 +352,7 @@ namespace ExportTasks
                 // lookup.
                 if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.ags))
                 {
-                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), await this.tf.__naca6d4e37debfe7d592652fd());
+                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), System.Convert.ToInt64(this.tf.__n75d6f53eed260574c386292f()));
                     columnDirectory = webDirectory;
                 }
 
