@@ -493,11 +493,11 @@ namespace ExportTasks
                     }
                     else
                     {
-                        // A dynamic folder is resolved per file, using its size, and placed under
-                        // the root.
+                        // A dynamic folder is resolved per file, using its item id, and placed
+                        // under the root.
                         if (!string.IsNullOrEmpty(Settings.CurrentItem.DynamicFolder))
                         {
-                            string dynamicFolder = await ExportContext.ResolveDynamicFolderAsync(Settings.CurrentItem.DynamicFolder.Trim(), await SourceFile.GetSizeAsync());
+                            string dynamicFolder = await ExportContext.ResolveDynamicFolderAsync(Settings.CurrentItem.DynamicFolder.Trim(), Convert.ToInt64(SourceFile.GetItemId()));
                             targetDirectory = absoluteFile = itemRootFolder + StringTable.ReadPathSeparator() + dynamicFolder;
                         }
                         else
