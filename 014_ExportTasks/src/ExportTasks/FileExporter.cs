@@ -112,12 +112,12 @@ namespace ExportTasks
                 }
                 else if(this.Settings.CurrentItem.agr.ImportTopLevelOnly)
                 {
-                    string parentWeb = await this.tf.RpBinZ();
-                    // Removing the parent web prefix and any trailing '/' leaves a relative path.
-                    // Its comparison form depends on the item type below: folders compare a
-                    // decoded absolute URL against KSsPu, other items compare against the parent's
-                    // own path.
-                    string relativeWebUrl = (await this.tf.__n3a21fcf66279c01ec0056d00())?.Replace(parentWeb, string.Empty).TrimEnd(new char[] { '/' });
+                    // Removing the last segment (the item name) and any trailing '/' leaves the
+                    // parent's path. Its comparison form depends on the item type below: folders
+                    // compare a decoded absolute URL against KSsPu, other items compare against
+                    // the parent's own path.
+                    string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                    relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
                     {
                         // The relative path is resolved against the site URL and URL-decoded, so
@@ -151,8 +151,8 @@ namespace ExportTasks
 
                 if (ExportTasks.SharePointListExporter.TaskSettings.FolderMetadataRules.Count > 0)
                 {
-                    string parentWeb = await this.tf.RpBinZ();
-                    string relativeWebUrl = (await this.tf.__n3a21fcf66279c01ec0056d00())?.Replace(parentWeb, string.Empty).TrimEnd(new char[] { '/' });
+                    string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                    relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     // An item whose relative URL appears in ExtraColumnsList is excluded without
                     // any status or counter change.
                     if (this.Settings.ExtraColumnsList.Contains(relativeWebUrl))
