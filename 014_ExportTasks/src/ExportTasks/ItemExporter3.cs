@@ -136,7 +136,7 @@ namespace ExportTasks
 
                     // Removing the item name and the trailing slash leaves the URL of the folder
                     // that holds the file.
-                    topLevelDocPathToCompare = topLevelDocPathToCompare.Replace(CurrentItemName, string.Empty);
+                    topLevelDocPathToCompare = topLevelDocPathToCompare.Substring(0, topLevelDocPathToCompare.LastIndexOf('/') + 1);
                     topLevelDocPathToCompare = topLevelDocPathToCompare.TrimEnd(new char[] { '/' });
 
                     // For a folder export the parent URL is made absolute and decoded before
@@ -172,7 +172,8 @@ namespace ExportTasks
 
                 if (SharePointListExporter.TaskSettings.FolderMetadataRules.Count > 0)
                 {
-                    fileToCompare = SourceFile.GetUrlAsync().Result.Replace(CurrentItemName, "");
+                    fileToCompare = SourceFile.GetUrlAsync().Result;
+                    fileToCompare = fileToCompare.Substring(0, fileToCompare.LastIndexOf('/') + 1);
                     fileToCompare = fileToCompare.TrimEnd(new char[] { '/' });
 
                     // Files under a folder in this list are excluded without changing status or
@@ -217,6 +218,7 @@ namespace ExportTasks
                 ResultInfo.Message = ex.Message;
 
                 DiagnosticLogger.GetWriter().WriteError(LogGuid, StringTable.ReadText001(), StringTable.ReadText331(), new string[] { ex.Message });
+                return false;
             }
 
             return true;
@@ -430,7 +432,7 @@ namespace ExportTasks
 
                             if (SharePointListExporter.TaskSettings.CompressionSettings.EnablePackaging && SharePointListExporter.TaskSettings.CompressionSettings.EnableDocumentSetPackaging)
                             {
-                                var reqFileAbsoluteUrl = fileServerUrl.Replace(CurrentItemName, string.Empty);
+                                var reqFileAbsoluteUrl = fileServerUrl.Substring(0, fileServerUrl.LastIndexOf('/') + 1);
                                 reqFileAbsoluteUrl =
                                     new Uri(new Uri(SourceFile.GetList().GetWeb().GetUrl()), reqFileAbsoluteUrl).AbsoluteUri;
                                 reqFileAbsoluteUrl = HttpUtility.UrlDecode(reqFileAbsoluteUrl);
