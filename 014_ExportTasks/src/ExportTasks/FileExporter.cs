@@ -476,7 +476,7 @@ namespace ExportTasks
                 
                 // With packaging enabled, a subfolder named after this session's GUID is created
                 // inside the attachment folder first.
-                if (ExportTasks.SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging)
+                if (ExportTasks.SharePointListExporter.TaskSettings.CompressionSettings.EnablePackaging && ExportTasks.SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging)
                 {
                     FileSystem.LongPathFile2.CreateDirectory(System.IO.Path.Combine(this.exportFolder, this.SessionGuid.ToString()));
                 }
