@@ -31,10 +31,10 @@ namespace App.Resources
                 {
                     foreach (KeyValuePair<string, string> values in metadataValueCollection)
                     {
-                        string email = values.Key;
+                        string displayName = values.Key;
                         // The key is passed as the display name argument and the value as the
                         // email argument. Prepending reverses the order of items.
-                        metadataString = SplitValueMetadata.ApplyFormat(values.Value, email, exportTimeZoneFormat.customFormat)
+                        metadataString = SplitValueMetadata.ApplyFormat(displayName, values.Value, exportTimeZoneFormat.customFormat)
                             + StringTable.DecodeAt8610Len2() + metadataString;
                     }
                 }
