@@ -225,12 +225,11 @@ namespace ExportTasks
                     ExportResult.LastFolderQuery = RuleFilter;
                 }
 
-                metadataRuleValue = ExportResult.LastFolderQuery;
+                metadataRuleValue = ExportResult.LastFolderQuery ?? string.Empty;
 
-                // This marker is searched for in RuleFilter, while the replacement works on
-                // metadataRuleValue; with an empty RuleFilter the stored query is not checked for
-                // it.
-                if (RuleFilter.Contains(StringTable.ReadTextAt18902Length90()))
+                // This marker is searched for in metadataRuleValue, which holds the filter or the
+                // last stored folder query.
+                if (metadataRuleValue.Contains(StringTable.ReadTextAt18902Length90()))
                 {
                     UsesExportDate = true;
                     DateTime lastExportDate = DateTime.MinValue;
