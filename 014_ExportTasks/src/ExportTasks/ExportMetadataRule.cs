@@ -71,12 +71,11 @@ namespace ExportTasks
                 {
                     ExportResult.LastItemQuery = RuleFilter;
                 }
-                tempItemRuleMeta = ExportResult.LastItemQuery;
+                tempItemRuleMeta = ExportResult.LastItemQuery ?? string.Empty;
 
-                // The placeholder is looked up in RuleFilter, not in tempItemRuleMeta, so an empty
-                // RuleFilter reuses the previous LastItemQuery but still only gets its placeholder
-                // replaced if RuleFilter itself has it.
-                if (RuleFilter.Contains(StringTable.ReadTextAt18902Length90()))
+                // The placeholder is looked up in tempItemRuleMeta, which holds the filter or the
+                // previous LastItemQuery.
+                if (tempItemRuleMeta.Contains(StringTable.ReadTextAt18902Length90()))
                 {
                     UsesExportHistory = true;
 
