@@ -273,6 +273,10 @@ namespace ExportTasks
                 if (!task.ExportSettings.nDxSL.agr.ImportTopLevelOnly && !task.ExportSettings.nDxSL.agr.ImportWithFolderStructure && !task.ExportSettings.nDxSL.agr.ImportFolderStructureOnly && !task.ExportSettings.nDxSL.agr.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.nDxSL.ags))
                 {
                     subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.nDxSL.ags.Trim(), Convert.ToInt64(zo.__n75d6f53eed260574c386292f()));
+                    if (FileExporter.IsUnsafeRelativePath(subFolder.TrimStart(new char[1] { '\\' })))
+                    {
+                        throw new InvalidOperationException();
+                    }
                 }
                 if (subFolder != "")
                 {
