@@ -500,6 +500,10 @@ namespace ExportTasks
                         if (!string.IsNullOrEmpty(Settings.CurrentItem.DynamicFolder))
                         {
                             string dynamicFolder = await ExportContext.ResolveDynamicFolderAsync(Settings.CurrentItem.DynamicFolder.Trim(), Convert.ToInt64(SourceFile.GetItemId()));
+                            if (FileExporter.IsUnsafeRelativePath(dynamicFolder))
+                            {
+                                throw new InvalidOperationException();
+                            }
                             targetDirectory = absoluteFile = itemRootFolder + StringTable.ReadPathSeparator() + dynamicFolder;
                         }
                         else
