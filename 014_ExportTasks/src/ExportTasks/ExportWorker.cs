@@ -581,9 +581,9 @@ namespace ExportTasks
                     {
                         using (ZipArchive archive = ZipFile.OpenRead(path))
                         {
-                            // This match uses Contains, not equality, so any entry whose full name
-                            // includes entryName counts as existing.
-                            entry = archive.Entries.FirstOrDefault((ZipArchiveEntry x) => x.FullName.Contains(entryName));
+                            // Matched by the whole entry name, as ContainsEntry does, so only an
+                            // entry with exactly this name counts as existing.
+                            entry = archive.Entries.FirstOrDefault((ZipArchiveEntry x) => string.Equals(x.FullName, ZipArchiveWriter.NormalizeEntryName(entryName), StringComparison.InvariantCultureIgnoreCase));
                         }
                         exists = entry != null;
                     }
