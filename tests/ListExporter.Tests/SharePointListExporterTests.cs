@@ -55,6 +55,35 @@ namespace ListExporter.Tests
             Assert.Equal(3, written.Length);
         }
 
+        [Fact]
+        public void XlsxMetadataFile_NamesEachCellByItsColumnAndRow()
+        {
+            Directory.CreateDirectory(folder);
+            SharePointListExporter.TaskSettings = new TaskSettings();
+            string path = Path.Combine(folder, "metadata.xlsx");
+            var workbook = new SpreadsheetWriter2(path);
+            var columns = new List<string> { "Title", "Modified" };
+            var rows = new Dictionary<string, Dictionary<string, string>>
+            {
+                { "1", new Dictionary<string, string> { { "Title", "readme.txt" }, { "Modified", "2026-01-15" } } }
+            };
+
+            iGdx4.ExportSession writer = iGdx4.ExportSession.Open(path, MetadataOptions.MetadataFileType.XLSX, workbook, "Shared Documents", null);
+            writer.Create();
+            writer.Initialize();
+            writer.WriteColumnHeaders(columns);
+            writer.WriteRows(rows, columns);
+            writer.CloseWriter();
+            workbook.Save2();
+
+            using (SpreadsheetDocument document = SpreadsheetDocument.Open(path, false))
+            {
+                Row[] written = document.WorkbookPart.WorksheetParts.Single().Worksheet.Descendants<Row>().ToArray();
+                Assert.Equal(new uint[] { 1, 2 }, written.Select(row => row.RowIndex.Value).ToArray());
+                Assert.Equal(new[] { "A1", "B1", "A2", "B2" }, written.SelectMany(row => row.Elements<Cell>()).Select(c => c.CellReference.Value).ToArray());
+            }
+        }
+
         /// <summary>The file's header row and data rows, two cells each.</summary>
         private static string[][] ReadRows(string path, MetadataOptions.MetadataFileType format)
         {
