@@ -677,7 +677,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             #region SoapException Catch
             catch (System.Web.Services.Protocols.SoapException ex)
             {
-                message = ex.Detail.InnerText;
+                message = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 isUndoCheckedOut = false;
             }
             #endregion
