@@ -631,7 +631,7 @@ namespace Pelvera.XPlica.Exporting.Handlers
             }
             catch (System.Web.Services.Protocols.SoapException SPval)
             {
-                errormessage = SPval.Detail.InnerText;
+                errormessage = SPval.Detail != null ? SPval.Detail.InnerText : SPval.Message;
                 success = false;
             }
             catch (Exception exe)
