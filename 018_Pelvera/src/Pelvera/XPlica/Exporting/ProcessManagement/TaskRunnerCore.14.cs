@@ -246,12 +246,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // XPL-000025 Log Textbased Migration error logs - Start
                                 try
                                 {
-                                    // Version labels are compared as numbers, e.g. "3.0" > "2.5"
+                                    // Version labels are compared as versions, e.g. "1.10" > "1.9"
                                     // gives true. A label that does not parse throws here, is
                                     // logged and leaves the flag false, so only the timestamp then
                                     // decides.
-                                    isSourceVersionLargeLocal = Convert.ToDouble(_actionSourceFileVersion) 
-                                        > Convert.ToDouble(vl);
+                                    isSourceVersionLargeLocal = new Version(_actionSourceFileVersion) 
+                                        > new Version(vl);
                                 }
                                 catch (Exception excepVersion)
                                 {
@@ -292,11 +292,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 // The source version is parsed before the empty check, so an
                                 // unparsable source label drops to the catch and leaves isCreated
                                 // true.
-                                double version = Convert.ToDouble(_actionSourceFileVersion);
+                                Version version = new Version(_actionSourceFileVersion);
 
                                 if (!string.IsNullOrEmpty(lastMigratedVersion))
                                 {
-                                    double oldVersion = Convert.ToDouble(lastMigratedVersion);
+                                    Version oldVersion = new Version(lastMigratedVersion);
 
                                     // Only a strictly higher version is written: last migrated
                                     // "2.0" with source "2.0" gives false, "2.1" gives true. When
