@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Reflection;
@@ -138,6 +139,30 @@ namespace Migrator.Tests
             }
             MigrateListPermissions(SPPermissionSettings.ListInheritanceOption.AsInSource);
             Assert.True(HasUniqueRoleAssignments(_destinationUrl));
+        }
+
+        // The task leaves two views out: the list cache takes neither of them for the destination, and each other view once.
+        [Fact]
+        public void ExcludedViewsAreLeftOutAndEachOtherViewTakenOnce()
+        {
+            using (ClientContext context = Context(_sourceUrl))
+            {
+                foreach (string title in new[] { "Open", "Closed" })
+                    context.Web.Lists.GetByTitle("Contracts").Views.Add(new ViewCreationInformation { Title = title, ViewFields = new[] { "LinkTitle" } });
+                context.ExecuteQuery();
+            }
+            SPWeb sourceWeb = ConnectWeb(_sourceUrl);
+            SPWeb destinationWeb = ConnectWeb(_destinationUrl);
+            TaskRunnerCore runner = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+            TaskSettings task = TaskSettings.CreateInstance("", "");
+            task.Metadata.ExportSharePointViews = ExportSharePointViewsOptions.DoNotExportExcluded;
+            task.Metadata.Views.Add("Open");
+            task.Metadata.Views.Add("Closed");
+
+            ListDetailsCache cache = new ListDetailsCache(new IXPlicaList(sourceWeb.Lists["Contracts"]), new IXPlicaList(destinationWeb.Lists["Contracts"]), task,
+                new System.Collections.Generic.List<System.Data.DataColumn>(), null, false, destinationWeb, runner, false);
+
+            Assert.Equal(new[] { "All Items" }, cache.DestinationListCreateViews.Select(view => view.Title));
         }
     }
 }
