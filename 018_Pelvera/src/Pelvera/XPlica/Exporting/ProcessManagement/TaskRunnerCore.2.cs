@@ -847,6 +847,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                 var webPartDetail = new WebPartManager();
                                                 webPartDetail.SourceURl = String.Concat(sourceWeb.WebUrl.Trim().TrimEnd(XPlicaConstants.UrlSepratorCharacterArray), XPlicaConstants.UrlSeparatorCharacter,
                                                     fileName);
+                                                webPartDetail.TargetList = _destinationList;
                                                 webPartDetail.FileWebPartDetails.Add(fileWebPart);
                                                 _rootPageWebparts.Add(webPartDetail);
                                             }
