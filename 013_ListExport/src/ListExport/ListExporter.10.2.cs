@@ -285,15 +285,23 @@ namespace ListExport
                                 iRmysZ = drDtpZ.__nec6e1c77fb34b500939e1aa0();
                                 App.ExportFilters.CamlRuleBuilder.TimeOffsetMinutes = drDtpZ.b3xyB();
                                 App.ExportFilters.CamlRuleBuilder.VersionMode = drDtpZ.__n44743630dc4ac83e8f128480();
-                                // CreateRootFolder is forced to true after the first list and
-                                // stays on for the rest of the run, including the later
-                                // ExportListNode calls.
+                                // CreateRootFolder is forced to true while this list is exported;
+                                // the previous value is restored afterwards, so the later
+                                // ExportListNode calls see the user's setting.
+                                bool createRootFolder = ExportSettings.FolderOptions.CreateRootFolder;
                                 ExportSettings.FolderOptions.CreateRootFolder = true;
 
                                 // Break is passed up at once, and the remaining lists in this node
                                 // are skipped.
-                                if (ExportRemoteObject(strFeatures) == ListExporter.ProcessState.Break)
-                                    return ListExporter.ProcessState.Break;
+                                try
+                                {
+                                    if (ExportRemoteObject(strFeatures) == ListExporter.ProcessState.Break)
+                                        return ListExporter.ProcessState.Break;
+                                }
+                                finally
+                                {
+                                    ExportSettings.FolderOptions.CreateRootFolder = createRootFolder;
+                                }
                             }
                             else
                             {
