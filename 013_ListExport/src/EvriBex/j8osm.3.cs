@@ -89,11 +89,19 @@ namespace EvriBex
                                 iRmysZ = listInfo.__nec6e1c77fb34b500939e1aa0();
                                 b.f.jYmgP = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
-                                // Root folder creation is forced on for every site, whatever the
-                                // task setting says.
+                                // Root folder creation is forced on while this site is exported;
+                                // the task setting is restored afterwards for the later entries.
+                                bool createRootFolder = hw.FolderOptions.CreateRootFolder;
                                 hw.FolderOptions.CreateRootFolder = true;
-                                if (ProcessCurrentSite(sitePath) == j8osm.ProcessState.Break)
-                                    return j8osm.ProcessState.Break;
+                                try
+                                {
+                                    if (ProcessCurrentSite(sitePath) == j8osm.ProcessState.Break)
+                                        return j8osm.ProcessState.Break;
+                                }
+                                finally
+                                {
+                                    hw.FolderOptions.CreateRootFolder = createRootFolder;
+                                }
                             }
                             else
                             {
