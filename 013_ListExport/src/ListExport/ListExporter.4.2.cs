@@ -774,6 +774,9 @@ namespace ListExport
                                             }
                                             catch (Exception exception)
                                             {
+                                                resultCode = -7;
+                                                errorMessage = exception.Message;
+                                                resultText = StringTable.ReadStringAt6196Len68();
                                                 LogProvider.Instance().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1092(), exception.Message);
                                             }
                                             finally
@@ -892,6 +895,9 @@ namespace ListExport
                                     }
                                     catch (Exception exception)
                                     {
+                                        resultCode = -7;
+                                        errorMessage = exception.Message;
+                                        resultText = StringTable.ReadStringAt6196Len68();
                                         LogProvider.Instance().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1102(), exception.Message);
                                     }
                                 }
@@ -930,6 +936,7 @@ namespace ListExport
                             resultCode = -7;
                             errorMessage = exception.Message;
                             resultText = StringTable.ReadStringAt6196Len68();
+                            nothingExported = false;
                             LogProvider.Instance().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1112(), exception.Message);
                         }
                     }
@@ -956,6 +963,7 @@ namespace ListExport
                     resultCode = -7;
                     errorMessage = exception.Message;
                     resultText = StringTable.ReadStringAt6196Len68();
+                    nothingExported = false;
                     LogProvider.Instance().WriteToLog(StringTable.ReadText039(), StringTable.ReadText1122(), exception.Message);
                 }
             }
