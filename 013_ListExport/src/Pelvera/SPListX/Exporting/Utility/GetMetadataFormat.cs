@@ -62,10 +62,10 @@ namespace Pelvera.SPListX.Exporting.Utility
                                 if (gListData.IsList)
                                     columnValue = System.Web.HttpUtility.HtmlDecode(columnValue);
                                 // The decimal-separator format goes through AssignNumber. The
-                                // period-separator format passes the text through unchanged.
+                                // period-separator format, and any other, passes the text through unchanged.
                                 if (metadataFormat.customFormat.Equals(eNumberDecimalSeparator))
                                     gListData.Add(AssignNumber(columnValue));
-                                else if (metadataFormat.customFormat.Equals(eNumberPeriodSeparator))
+                                else
                                     gListData.Add(columnValue);
                             }
                             catch (Exception exMetaData)
@@ -75,7 +75,7 @@ namespace Pelvera.SPListX.Exporting.Utility
                                     fieldValue = System.Web.HttpUtility.HtmlDecode(fieldValue);
                                 if (metadataFormat.customFormat.Equals(eNumberDecimalSeparator))
                                     gListData.Add(AssignNumber(fieldValue));
-                                else if (metadataFormat.customFormat.Equals(eNumberPeriodSeparator))
+                                else
                                     gListData.Add(fieldValue);
                             }
                         }
@@ -85,7 +85,7 @@ namespace Pelvera.SPListX.Exporting.Utility
                                 fieldValue = System.Web.HttpUtility.HtmlDecode(fieldValue);
                             if (metadataFormat.customFormat.Equals(eNumberDecimalSeparator))
                                 gListData.Add(AssignNumber(fieldValue));
-                            else if (metadataFormat.customFormat.Equals(eNumberPeriodSeparator))
+                            else
                                 gListData.Add(fieldValue);
                         }
                         break;
