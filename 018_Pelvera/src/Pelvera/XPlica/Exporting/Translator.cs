@@ -135,7 +135,7 @@ namespace Pelvera.XPlica.Exporting
                                         // condition stays empty and no term is added.
                                         if (DateTime.TryParse(subRule.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out date))
                                         {
-                                            condition = subRule.Relation + ExportStrings.FieldOpen() + subRule.InternalName + ExportStrings.FieldOperatorSeparator() + subRule.Operator + ExportStrings.DateValuePrefix() + date.Date.ToString() + ExportStrings.ClosingSuffix();
+                                            condition = subRule.Relation + ExportStrings.FieldOpen() + subRule.InternalName + ExportStrings.FieldOperatorSeparator() + subRule.Operator + ExportStrings.DateValuePrefix() + date.Date.ToString(CultureInfo.InvariantCulture) + ExportStrings.ClosingSuffix();
                                         }
                                     }
                                     else if (subRule.Type == ExportStrings.NumberType() || subRule.Type == ExportStrings.CurrencyType())
@@ -336,7 +336,7 @@ namespace Pelvera.XPlica.Exporting
                                         DateTime date = DateTime.MinValue;
                                         if (DateTime.TryParse(subRule.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out date))
                                         {
-                                            condition = relation + ExportStrings.FieldOpen() + subRule.InternalName + ExportStrings.FieldOperatorSeparator() + subRule.Operator + ExportStrings.DateValuePrefix() + date.Date.ToString() + ExportStrings.ClosingSuffix();
+                                            condition = relation + ExportStrings.FieldOpen() + subRule.InternalName + ExportStrings.FieldOperatorSeparator() + subRule.Operator + ExportStrings.DateValuePrefix() + date.Date.ToString(CultureInfo.InvariantCulture) + ExportStrings.ClosingSuffix();
                                         }
                                     }
                                     else if (subRule.Type == ExportStrings.NumberType() || subRule.Type == ExportStrings.CurrencyType())
