@@ -76,24 +76,23 @@ namespace EvriBex
                                 // appended. This also affects the Contains check below.
                                 rules.InternalRule = rules.InternalRule.TrimStart(trimChars);
                                 // When the whole rule is only the or marker, that marker is added
-                                // to the relation. In this method only the multi-choice branch
-                                // reads relation; the other branches use SubRules.Relation
-                                // directly.
+                                // to the relation, which every branch below starts its
+                                // condition with.
                                 if (string.Equals(originalRule, orRelation))
                                 {
                                     relation = relation + orRelation;
                                 }
                                 if ((subRules.Operator == b.ar.о()) || (subRules.Operator == b.ar.п()))
                                 {
-                                    condition = subRules.Relation + b.ar.р() + rules.SubRules.InternalName + b.ar.с() + rules.SubRules.Operator;
+                                    condition = relation + b.ar.р() + rules.SubRules.InternalName + b.ar.с() + rules.SubRules.Operator;
                                 }
                                 else if (subRules.Operator == b.ar.т())
                                 {
-                                    condition = subRules.Relation + b.ar.р() + subRules.InternalName + b.ar.у() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value + b.ar.ф());
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value + b.ar.ф());
                                 }
                                 else if (subRules.Operator == b.ar.ч())
                                 {
-                                    condition = subRules.Relation + b.ar.р() + subRules.InternalName + b.ar.у() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ф() + subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.у() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ф() + subRules.Value);
                                 }
                                 else if (subRules.Operator == b.ar.ц())
                                 {
@@ -130,22 +129,22 @@ namespace EvriBex
                                 }
                                 else if (subRules.Operator == b.ar.щ())
                                 {
-                                    condition = subRules.Relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ы() + subRules.Value + b.ar.ь());
+                                    condition = relation + b.ar.ъ() + subRules.InternalName + b.ar.у() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(b.ar.ы() + subRules.Value + b.ar.ь());
                                 }
                                 else if (subRules.Type == b.ar.Έ())
                                 {
                                     DateTime date = DateTime.MinValue;
                                     // If parsing fails, TryParse leaves date at DateTime.MinValue,
-                                    // so the condition is built with that date. The text comes
-                                    // from date.Date.ToString(), which uses the current culture.
+                                    // so the condition is built with that date. The date is
+                                    // written in the invariant culture.
                                     DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out date);
-                                    condition = subRules.Relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.я() + date.Date.ToString() + b.ar.Щ();
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.я() + date.Date.ToString(CultureInfo.InvariantCulture) + b.ar.Щ();
                                 }
                                 else if ((subRules.Type == b.ar.Ή()) || (subRules.Type == b.ar.Є()))
                                 {
                                     // These numeric-like types are written without the quoting
                                     // helper, so the value goes into the filter as typed.
-                                    condition = subRules.Relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + subRules.Value;
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + subRules.Value;
                                 }
                                 else if ((subRules.DisplayName.ToLower() == b.ar.ё()) && (subRules.Type == b.ar.vn()))
                                 {
@@ -158,11 +157,11 @@ namespace EvriBex
                                     {
                                         subRules.Value = subRules.Value + b.ar.ђ();
                                     }
-                                    condition = subRules.Relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
                                 }
                                 else
                                 {
-                                    condition = subRules.Relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.Π() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
                                 }
                                 // Skips a condition that InternalRule already contains. This keeps
                                 // repeated runs over the same rule objects from stacking
@@ -328,7 +327,7 @@ namespace EvriBex
                                 {
                                     DateTime date = DateTime.MinValue;
                                     DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out date);
-                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.я() + date.Date.ToString() + b.ar.Щ();
+                                    condition = relation + b.ar.р() + subRules.InternalName + b.ar.с() + subRules.Operator + b.ar.я() + date.Date.ToString(CultureInfo.InvariantCulture) + b.ar.Щ();
                                 }
                                 else if ((subRules.Type == b.ar.Ή()) || (subRules.Type == b.ar.Є()))
                                 {
