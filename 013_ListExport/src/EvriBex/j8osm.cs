@@ -91,15 +91,15 @@ namespace EvriBex
                                     }
                                     if (subRule.Operator == bg.bgo() || subRule.Operator == bg.bgp())
                                     {
-                                        condition = subRule.Relation + bg.aog() + rule.SubRules.InternalName + bg.bgq() + rule.SubRules.Operator;
+                                        condition = relation + bg.aog() + rule.SubRules.InternalName + bg.bgq() + rule.SubRules.Operator;
                                     }
                                     else if (subRule.Operator == bg.bgr())
                                     {
-                                        condition = subRule.Relation + bg.aog() + subRule.InternalName + bg.bgs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value + bg.adj());
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value + bg.adj());
                                     }
                                     else if (subRule.Operator == bg.bgt())
                                     {
-                                        condition = subRule.Relation + bg.aog() + subRule.InternalName + bg.bgs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.adj() + subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.adj() + subRule.Value);
                                     }
                                     else if (subRule.Operator == bg.bgu())
                                     {
@@ -135,20 +135,20 @@ namespace EvriBex
                                     }
                                     else if (subRule.Operator == bg.bgx())
                                     {
-                                        condition = subRule.Relation + bg.bgy() + subRule.InternalName + bg.bgs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value) + bg.Ќ();
+                                        condition = relation + bg.bgy() + subRule.InternalName + bg.bgs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(bg.bgz() + subRule.Value + bg.bha()) + bg.bhb() + subRule.InternalName + bg.bhc() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value) + bg.Ќ();
                                     }
                                     else if (subRule.Type == bg.alj())
                                     {
                                         DateTime date = DateTime.MinValue;
                                         // If TryParse fails, date becomes DateTime.MinValue and
                                         // the condition is still built with that date. Only the
-                                        // date part is used, formatted with the current culture.
+                                        // date part is used, formatted with the invariant culture.
                                         DateTime.TryParse(subRule.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out date);
-                                        condition = subRule.Relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.bhd() + date.Date.ToString() + bg.ъ();
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.bhd() + date.Date.ToString(CultureInfo.InvariantCulture) + bg.ъ();
                                     }
                                     else if (subRule.Type == bg.alk() || subRule.Type == bg.avn())
                                     {
-                                        condition = subRule.Relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + subRule.Value;
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + subRule.Value;
                                     }
                                     else if (subRule.DisplayName.ToLower() == bg.ava() && subRule.Type == bg.з())
                                     {
@@ -162,11 +162,11 @@ namespace EvriBex
                                             subRule.Value = subRule.Value + bg.bhe();
                                         }
 
-                                        condition = subRule.Relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
                                     }
                                     else
                                     {
-                                        condition = subRule.Relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
                                     }
                                     // The rule objects are changed in place, so running this
                                     // method again on the same rules would find the condition
@@ -245,8 +245,8 @@ namespace EvriBex
         }
         /// <summary>
         /// Does the same work as nn but writes to hg and logs under bg.bhh(). It also has extra
-        /// branches for the types bg.aoe() and bg.ali(). In most branches it uses relation, which
-        /// carries the open bracket, where nn uses subRule.Relation.
+        /// branches for the types bg.aoe() and bg.ali(). Like nn, it starts each condition with
+        /// relation, which carries the open bracket.
         /// </summary>
         private void no(List<ExportRules> rules)
         {
@@ -351,7 +351,7 @@ namespace EvriBex
                                     {
                                         DateTime date = DateTime.MinValue;
                                         DateTime.TryParse(subRule.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out date);
-                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.bhd() + date.Date.ToString() + bg.ъ();
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.bhd() + date.Date.ToString(CultureInfo.InvariantCulture) + bg.ъ();
                                     }
                                     else if (subRule.Type == bg.alk() || subRule.Type == bg.avn())
                                     {
@@ -375,7 +375,7 @@ namespace EvriBex
                                         // recognise, so an unknown value still produces a
                                         // condition, with an empty value.
                                         string mappedValue = np(subRule.Value);
-                                        condition = subRule.Relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(mappedValue);
+                                        condition = relation + bg.aog() + subRule.InternalName + bg.bgq() + subRule.Operator + bg.Ұ() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(mappedValue);
                                     }
                                     else if (subRule.DisplayName.ToLower() == bg.ava() && subRule.Type == bg.з())
                                     {
