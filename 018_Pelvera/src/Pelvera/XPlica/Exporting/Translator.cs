@@ -558,6 +558,7 @@ namespace Pelvera.XPlica.Exporting
                     ItemTokenExists = true;
                     DataRow[] dataRows = null;
                     var dataRowStringValue = "";
+                    modifiedByFilter = string.Empty;
                     // The status is refreshed before Exists is read, so the check reflects the
                     // current state.
                     resultRules.ResetStatus();
@@ -582,8 +583,8 @@ namespace Pelvera.XPlica.Exporting
                     else
                         dataRowStringValue = DateTime.MinValue.ToString();
 
-                    // The modified-by field is set only when a log row is read, so it can still
-                    // hold a value from an earlier call.
+                    // The modified-by field is cleared above and set only when a log row is
+                    // read, so a value from an earlier call is never used.
                     if (!string.IsNullOrEmpty(modifiedByFilter))
                     {
                         ItemToken = ItemToken.Replace(ExportStrings.ModifiedIncrementToken(), ExportStrings.DateTokenStart() + dataRowStringValue + ExportStrings.ModifiedByFilterPart() + modifiedByFilter);
@@ -656,6 +657,7 @@ namespace Pelvera.XPlica.Exporting
                 {
                     DataRow[] dataRows = null;
                     var dataRowStringValue = "";
+                    modifiedByFilter = string.Empty;
                     ItemTokenExists = true;
                     resultRules.ResetStatus();
                     if (resultRules.Exists)
