@@ -126,7 +126,7 @@ public partial class TaskRunnerCore : TaskRunnerBase, ITaskRunner
 
                         string relativeFolderUrl = folder.RelativeUrl;
                         var webRelativeUrl = clientContext.Web.ServerRelativeUrl;
-                        var item = clientContext.Web.GetFileByServerRelativeUrl(relativeFolderUrl).ListItemAllFields;
+                        var item = clientContext.Web.GetFolderByServerRelativeUrl(relativeFolderUrl).ListItemAllFields;
                         var list = item.ParentList;
                         clientContext.Load(list);
                         clientContext.Load(item);
