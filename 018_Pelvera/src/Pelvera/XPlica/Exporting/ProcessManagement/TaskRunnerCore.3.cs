@@ -299,11 +299,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                             _actionName = XPlicaSR.WU_FormPageWebparts;
                             UpdateRunnerUI(_actionName, _index, UIUpdateState.Migration);
-                            // Unlike the list and file regions, this loop has no per-item catch.
-                            // Any exception leaves through the outer catch of the method, which
-                            // also skips the file page region.
+                            // A failure for one list or form is logged, and the remaining forms and the
+                            // file page region still run.
                             foreach (WebPartManager webpart in _formPageWebparts)
                             {
+                                try
+                                {
                                 _actionSource = webpart.SourceList.GetListUrl();
                                 _actionDestination = webpart.TargetList.GetListUrl();
                                 UpdateRunnerUI(_actionName, _index, UIUpdateState.Migration);
@@ -316,6 +317,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 List<string> formPageDWPFiles = webpart.TargetList.GetFormPageSWPFiles();
                                 foreach (string formPageSWPFile in formPageSWPFiles)
                                 {
+                                    try
+                                    {
                                     string fileWithPath = webpart.SourceList.GetListUrl() + XPlicaSR.LS_FORMS_FOLDER + formPageSWPFile;
                                     // Only form files that exist by name in both the source and
                                     // target lists are processed. Files present only on one side
@@ -409,6 +412,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                                         }
                                     }
+                                    }
+                                    catch (Exception ex1)
+                                    {
+                                        ErrorLog.ActiveErrorLogWriter.WriteToLog(LogCategory.DisplayableException, XPlicaSR.LS_WebPart_Export_Failed, new object[] { ex1.Message, webpart.SourceList.GetListUrl() + XPlicaSR.LS_FORMS_FOLDER + formPageSWPFile, webpart.TargetList.GetListUrl() + XPlicaSR.LS_FORMS_FOLDER + formPageSWPFile });
+                                    }
+                                }
+                                }
+                                catch (Exception ex1)
+                                {
+                                    ErrorLog.ActiveErrorLogWriter.WriteToLog(LogCategory.DisplayableException, XPlicaSR.LS_WebPart_Export_Failed, new object[] { ex1.Message, webpart.SourceURl, webpart.TargetUrl });
                                 }
                             }
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(LogCategory.Exporting, SeverityLevel.Error, XPlicaSR.LS_FormsWebParts_Export_End);
@@ -486,12 +499,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             // manager mode is above 1, the list's major and minor
                                             // versioning is switched off, the page layout captured
                                             // earlier is written to the item, and then both flags
-                                            // are set back to what they were. The flags are
-                                            // restored only after the layout write succeeds. If an
-                                            // ExecuteQuery in between throws, the exception goes
-                                            // to the per-item catch and the list stays
-                                            // unversioned. Lists that had neither flag on are left
-                                            // untouched.
+                                            // are set back to what they were, in a finally block,
+                                            // so a failed layout write still restores them. Lists
+                                            // that had neither flag on are left untouched.
                                             if ((int)filewebpart.TargetList.GetWeb().RequestManager.GetMode() > 1 && isPublishing)
                                             {
                                                 //Versioning is switched off while the page layout is restored
@@ -515,21 +525,27 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                         ctx.ExecuteQuery();
                                                     }
 
-                                                    Microsoft.SharePoint.Client.File targetList = ctx.Web.GetFileByServerRelativeUrl(targetFile.GetServerRelativeUrl());
-                                                    ctx.Load(targetList);
-                                                    ctx.Load(targetList.ListItemAllFields);
-                                                    ctx.ExecuteQuery();
-
-                                                    Microsoft.SharePoint.Client.ListItem item1 = targetList.ListItemAllFields;
-                                                    item1[XPlicaSR.PublishingPageLayout] = approvedPageLayout;
-                                                    item1.Update();
-                                                    ctx.ExecuteQuery();
-                                                    if (isOriginalEnableVersioning || isOriginalEnableMinorVersions)
+                                                    try
                                                     {
-                                                        targetFormList.EnableVersioning = isOriginalEnableVersioning;
-                                                        targetFormList.EnableMinorVersions = isOriginalEnableMinorVersions;
-                                                        targetFormList.Update();
+                                                        Microsoft.SharePoint.Client.File targetList = ctx.Web.GetFileByServerRelativeUrl(targetFile.GetServerRelativeUrl());
+                                                        ctx.Load(targetList);
+                                                        ctx.Load(targetList.ListItemAllFields);
                                                         ctx.ExecuteQuery();
+
+                                                        Microsoft.SharePoint.Client.ListItem item1 = targetList.ListItemAllFields;
+                                                        item1[XPlicaSR.PublishingPageLayout] = approvedPageLayout;
+                                                        item1.Update();
+                                                        ctx.ExecuteQuery();
+                                                    }
+                                                    finally
+                                                    {
+                                                        if (isOriginalEnableVersioning || isOriginalEnableMinorVersions)
+                                                        {
+                                                            targetFormList.EnableVersioning = isOriginalEnableVersioning;
+                                                            targetFormList.EnableMinorVersions = isOriginalEnableMinorVersions;
+                                                            targetFormList.Update();
+                                                            ctx.ExecuteQuery();
+                                                        }
                                                     }
                                                 }
                                             }
