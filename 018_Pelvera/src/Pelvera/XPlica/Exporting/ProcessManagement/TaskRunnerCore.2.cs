@@ -1214,6 +1214,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						UpdateRunnerUI(Constants.MigratingFormWebPartsMessage, _index, UIUpdateState.Migration);
 						foreach (var webpartDetail in _formPageWebparts)
 						{
+							try
+							{
 							_actionSource = webpartDetail.SourceList.WebUrl;
 							_actionDestination = webpartDetail.TargetList.WebUrl;
 							UpdateRunnerUI(Constants.MigratingFormWebPartsMessage, _index, UIUpdateState.Migration);
@@ -1228,6 +1230,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 							foreach (string formKey in sourceFormPageUrl)
 							{
+								try
+								{
 								var formSourceUrl = webpartDetail.SourceList.WebUrl + "/" + formKey;
 								if (targetFormPageUrl.Contains(formKey))
 								{
@@ -1325,6 +1329,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 										}
 									}
 								}
+								}
+								catch (Exception ex)
+								{
+									ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.AssemblyName,
+										Constants.ErrorWebpartMigrationMessage, ex.Message, webpartDetail.SourceList.WebUrl + "/" + formKey, webpartDetail.TargetList.WebUrl + "/" + formKey);
+								}
+							}
+							}
+							catch (Exception ex)
+							{
+								ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.AssemblyName,
+									Constants.ErrorWebpartMigrationMessage, ex.Message, webpartDetail.SourceURl, webpartDetail.TargetUrl);
 							}
 						}
 						ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.ExportingAssemblyConstants,
@@ -1597,8 +1613,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                                                 // Versioning is switched off while the date fields
                                                 // are written so that the item update does not add a
-                                                // version. The original settings are restored
-                                                // afterwards.
+                                                // version. The original settings are restored in
+                                                // finally, also when the write fails.
                                                 if (enableVersioning == true || enableMinorVersions == true)
                                                 {
                                                     destinationList.EnableVersioning = false;
@@ -1606,23 +1622,29 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                     destinationList.Update();
                                                     destinationClientContext.ExecuteQuery();
                                                 }
-                                                // The item is reached through its file's
-                                                // server-relative URL, and it is loaded in the same
-                                                // round trip as the file.
-                                                var file = destinationClientContext.Web.GetFileByServerRelativeUrl(destFile.FileFullName); //FileLeafRef
-                                                destinationClientContext.Load(file);
-                                                destinationClientContext.Load(file.ListItemAllFields);
-                                                destinationClientContext.ExecuteQuery();
-                                                var item = file.ListItemAllFields;
-                                                item[Constants.ListAssetDatetimeFields] = listAssetDatetimeFieldsValue;
-                                                item.Update();
-                                                destinationClientContext.ExecuteQuery();
-                                                if (enableVersioning == true || enableMinorVersions == true)
+                                                try
                                                 {
-                                                    destinationList.EnableVersioning = enableVersioning;
-                                                    destinationList.EnableMinorVersions = enableMinorVersions;
-                                                    destinationList.Update();
+                                                    // The item is reached through its file's
+                                                    // server-relative URL, and it is loaded in the same
+                                                    // round trip as the file.
+                                                    var file = destinationClientContext.Web.GetFileByServerRelativeUrl(destFile.FileFullName); //FileLeafRef
+                                                    destinationClientContext.Load(file);
+                                                    destinationClientContext.Load(file.ListItemAllFields);
                                                     destinationClientContext.ExecuteQuery();
+                                                    var item = file.ListItemAllFields;
+                                                    item[Constants.ListAssetDatetimeFields] = listAssetDatetimeFieldsValue;
+                                                    item.Update();
+                                                    destinationClientContext.ExecuteQuery();
+                                                }
+                                                finally
+                                                {
+                                                    if (enableVersioning == true || enableMinorVersions == true)
+                                                    {
+                                                        destinationList.EnableVersioning = enableVersioning;
+                                                        destinationList.EnableMinorVersions = enableMinorVersions;
+                                                        destinationList.Update();
+                                                        destinationClientContext.ExecuteQuery();
+                                                    }
                                                 }
                                             }
                                         }
