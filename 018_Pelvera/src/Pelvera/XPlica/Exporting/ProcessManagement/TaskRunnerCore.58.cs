@@ -136,9 +136,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         itemFromDate = DateTime.MinValue.ToString();
                     }
 
-                    // _versionFromItemsMigrated is a field, so the value is not cleared here. A
-                    // version read for an earlier entity stays in it when this entity has no
-                    // matching row.
+                    // The field takes this entity's version, empty when it has no matching row, so
+                    // a version read for an earlier entity never applies.
+                    _versionFromItemsMigrated = migratedVersion;
                     if (!String.IsNullOrEmpty(_versionFromItemsMigrated))
                     {
                         _itemLastQualifiedQueryString = Constants.ModifiedOnCondition + itemFromDate + Constants.ModifiedOnEndConditionForAudit + _versionFromItemsMigrated;
@@ -387,8 +387,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         itemFromDate = DateTime.MinValue.ToString();
                     }
 
-                    // This field keeps its value across calls, so a version read for an earlier
-                    // item applies when this item has no matching row.
+                    // The field takes this item's version, empty when it has no matching row, so a
+                    // version read for an earlier item never applies.
+                    _versionFromItemsMigrated = migratedVersion;
                     if (!String.IsNullOrEmpty(_versionFromItemsMigrated))
                     {
                         _itemLastQualifiedQueryString = Constants.ModifiedOnCondition + itemFromDate + Constants.ModifiedOnEndConditionForAudit + _versionFromItemsMigrated;
