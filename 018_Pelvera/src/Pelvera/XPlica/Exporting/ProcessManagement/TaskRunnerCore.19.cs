@@ -88,17 +88,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				// migrated version. Later changes always fall through to the version-type rules.
 				if (isModifiedLater <= 0)
 				{
-					double versionFromItemsMigrated = 0.0;
+					System.Version versionFromItemsMigrated = new System.Version(0, 0);
 
 					//First time _versionFromItemsMigrated will be null
 					if (!string.IsNullOrEmpty(_versionFromItemsMigrated))
-						versionFromItemsMigrated = Convert.ToDouble(_versionFromItemsMigrated);
+						versionFromItemsMigrated = System.Version.Parse(_versionFromItemsMigrated);
 
-					double versionFromSPListItemVersion = Convert.ToDouble(versionIndex.ToString());
+					System.Version versionFromSPListItemVersion = versionIndex;
 
-					// Versions are compared as numbers: if "3.0" was migrated, 2.0 and 3.0 are
-					// skipped and 4.0 continues. With no migrated version recorded, the baseline
-					// is 0.0, so only versions above 0.0 continue.
+					// Versions are compared as versions: if "3.0" was migrated, 2.0 and 3.0 are
+					// skipped and 3.10 and 4.0 continue. With no migrated version recorded, the
+					// baseline is 0.0, so only versions above 0.0 continue.
 					if (versionFromItemsMigrated >= versionFromSPListItemVersion)
 					{
 						//Skip version - already migrated
