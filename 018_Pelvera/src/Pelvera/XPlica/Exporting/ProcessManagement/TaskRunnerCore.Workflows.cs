@@ -137,9 +137,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             catch (Exception exc)
             {
-                // The failure is only logged, not rethrown, so the caller must tell a partial
-                // result from a null one.
+                // The failure is logged and its message returned in errors, so the caller does
+                // not take a partial or null result for a complete one.
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.ErrorSourceName, _sourceWeb.WebUrl, exc.Message);
+                errors = exc.Message;
             }
 
             // If a later query fails, the entries gathered before the failure are still returned,
