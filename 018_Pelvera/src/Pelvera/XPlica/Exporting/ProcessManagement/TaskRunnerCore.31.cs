@@ -50,8 +50,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         SetFSObjType(targetItem, XPlicaListManagement15.br.lb());
 
                         // Batch mode is switched on only for version families above Online. It is
-                        // switched off again only in the success branch of the finally block, so a
-                        // failed save leaves it on.
+                        // switched off again in both branches of the finally block, so a failed save
+                        // does not leave it on.
                         if (targetItem.Context().Version.GetVersionFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.SPVersionFamily_Online)
                         {
                             targetItem.Context().RequestManager.SetBatchMode(true);
@@ -129,6 +129,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     if (!isImportSuccess)
                     {
+                        if (isBatchupdateEnabled)
+                        {
+                            targetItem.Context().RequestManager.SetBatchMode(false);
+                        }
                         _actionStatusIndex = -3;
                         _actionResult = -800;
                         _actionStatus = XPlicaListManagement15.br.lm();
