@@ -46,7 +46,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         ClientContext context = folder.RemotingObject.RequestManager.GetClientContext(folder.RemotingObject.GetSiteUrl());
                         string folderUrl = folder.GetServerRelativeUrl();
 
-                        Microsoft.SharePoint.Client.ListItem folderItem = context.Web.GetFileByServerRelativeUrl(folderUrl).ListItemAllFields;
+                        Microsoft.SharePoint.Client.ListItem folderItem = context.Web.GetFolderByServerRelativeUrl(folderUrl).ListItemAllFields;
                         Microsoft.SharePoint.Client.List parentList = folderItem.ParentList;
 
                         context.Load(context.Web.CurrentUser, user => user.Id);
