@@ -416,9 +416,9 @@ namespace nxZDiZ
                         // and the ExecuteQuery below go to that site.
                         ClientContext folderClientContext = exportSource.KsvQaZ().RequestManager.__n79c8caade6dd29ab138cc1e8(exportSource.KsvQaZ().__n35486bd99d56c30be7b46863());
                         string _sServerURL = exportSource.__n67ac09b0dd1dbc46bcbe3dee();
-                        // The folder is reached through GetFileByServerRelativeUrl and its
+                        // The folder is reached through GetFolderByServerRelativeUrl and its
                         // ListItemAllFields, using the server URL from the export source.
-                        Microsoft.SharePoint.Client.File file = folderClientContext.Web.GetFileByServerRelativeUrl(_sServerURL);
+                        Microsoft.SharePoint.Client.Folder file = folderClientContext.Web.GetFolderByServerRelativeUrl(_sServerURL);
                         ListItem liFolderItem = file.ListItemAllFields;
                         List folderList = liFolderItem.ParentList;
                         User _currentUser = folderClientContext.Web.CurrentUser;
