@@ -713,7 +713,7 @@ namespace App.Migration
                                 // root folder, the source unique ID, the source ID, the folder URL
                                 // and the suffix. The same values go to ReserveItemId in the
                                 // client-model branch below.
-                                byte[] buffer = Encoding.UTF8.GetBytes(string.Format(Strings.ReserveIdRequestFormat(), targetItem.GetWeb().GetId(), targetItem.GetList().GetRootFolderUrl(), sourceItem.GetProperties()[Strings.UniqueIdKey()], sourceItem.GetProperties()[Strings.IdKey()], folderUrl, Strings.RequestSuffix()));
+                                byte[] buffer = Encoding.UTF8.GetBytes(string.Format(Strings.ReserveIdRequestFormat(), targetItem.GetWeb().GetId(), System.Security.SecurityElement.Escape(targetItem.GetList().GetRootFolderUrl()), sourceItem.GetProperties()[Strings.UniqueIdKey()], sourceItem.GetProperties()[Strings.IdKey()], System.Security.SecurityElement.Escape(folderUrl), Strings.RequestSuffix()));
                                 int remaining = buffer.Length;
                                 request.ContentLength = remaining;
                                 requestStream = request.GetRequestStream();
