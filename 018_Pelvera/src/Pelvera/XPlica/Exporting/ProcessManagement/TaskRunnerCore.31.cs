@@ -297,9 +297,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 newTitle = item.Title;
                                 item.ResetStatus();
                                 // Two things lead to the first branch: a successful metadata
-                                // update, and the Overwrite option. Every other case, including a
-                                // failed metadata update, takes the second branch, which still
-                                // records result 1.
+                                // update, and the Overwrite option. A successful update without
+                                // Overwrite takes the second branch, which records result 1; a
+                                // failed update keeps the failure its update recorded.
                                 if (metadataUpdate && _taskSettings.ItemOptions.Option == Pelvera.XPlica.Exporting.Model.ItemOptions.ExistingItemSettingsOptions.Overwrite)
                                 {
                                     _actionRemarks = "";
@@ -333,7 +333,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaListManagement15.br.bmc(), XPlicaListManagement15.br.bqo(), exc.Message);
                                     }
                                 }
-                                else
+                                else if (metadataUpdate)
                                 {
                                     _actionRemarks = "";
 
@@ -591,7 +591,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 // This branch records result 1 and also increments
                                 // _entryItemErrors.
-                                if (UpdateMetadataValuesForFolderItem(item, sourceItem, absoluteSourceFilePath, hasUnique, out _actionDestinationFileVersion, out _actionFileSize) && _taskSettings.ItemOptions.Option == Pelvera.XPlica.Exporting.Model.ItemOptions.ExistingItemSettingsOptions.Overwrite)
+                                bool folderUpdate = UpdateMetadataValuesForFolderItem(item, sourceItem, absoluteSourceFilePath, hasUnique, out _actionDestinationFileVersion, out _actionFileSize);
+                                if (folderUpdate && _taskSettings.ItemOptions.Option == Pelvera.XPlica.Exporting.Model.ItemOptions.ExistingItemSettingsOptions.Overwrite)
                                 {
                                     _actionStatusIndex = 5;
 
@@ -606,7 +607,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     _fileVersionsExported++;
                                     _entryItemErrors++;
                                 }
-                                else
+                                else if (folderUpdate)
                                 {
 
                                     _actionRemarks = "";
