@@ -339,5 +339,22 @@ namespace Migrator.Tests
             Assert.Equal(CommonStrings.m_sMissingColumnExceptionMessage, refused.Message);
             Assert.Null(lookup.ContentTable);
         }
+
+        // An incremental run skips the versions up to the one it migrated last: after 1.9, version 1.10 is newer and is exported.
+        [Fact]
+        public void VersionAfterTheLastMigratedOneIsExported()
+        {
+            TaskRunnerCore runner = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+            TaskSettings task = TaskSettings.CreateInstance("", "");
+            task.FileOptions.VersionType = Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.AllVersions;
+            Action<string, object> set = (name, value) => typeof(TaskRunnerCore).GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(runner, value);
+            set("_taskSettings", task);
+            set("_itemConditionQuery", Constants.USE_ALTERNATE_MIGRATION);
+            set("_itemAuditDate", DateTime.Now);
+            set("_versionFromItemsMigrated", "1.9");
+
+            Assert.False(runner.CanExportFile(-1, new Version(1, 9), DateTime.Now.AddDays(-1)));
+            Assert.True(runner.CanExportFile(-1, new Version(1, 10), DateTime.Now.AddDays(-1)));
+        }
     }
 }
