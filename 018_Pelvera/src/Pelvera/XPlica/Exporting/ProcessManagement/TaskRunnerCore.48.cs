@@ -205,10 +205,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 																									
 																										workflowName = wfItem.WorkflowName;
 																										// If a lookup or creation in this block throws, the
-																										// error is logged under the list title and
-																										// publishing still goes ahead below. The IDs
-																										// resolved up to that point are used, and the rest
-																										// stay empty.
+																										// error is logged under the list title and the
+																										// workflow is skipped, so nothing is published
+																										// with partly resolved IDs.
 																										try
 																										{
 																												HistoryListId = "";
@@ -274,6 +273,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 																										{
 																								
 																												ErrorLog.ActiveErrorLogWriter.WriteToLog("Workflow Processing", "EDOCXARMAttachWorkflowsReusableError", new object[] {title, ex.Message});
+																												continue;
 																												}
 																										try
 																										{
