@@ -89,11 +89,19 @@ namespace EvriBex
                                 iRmysZ = listInfo.__nec6e1c77fb34b500939e1aa0();
                                 b.f.jYmgP = listInfo.b3xyB();
                                 b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
-                                // Root folder creation is forced on for every site, whatever the
-                                // task setting says.
+                                // Root folder creation is forced on while this site is exported;
+                                // the task setting is restored afterwards for the later entries.
+                                bool createRootFolder = hw.FolderOptions.CreateRootFolder;
                                 hw.FolderOptions.CreateRootFolder = true;
-                                if (ProcessCurrentSite(sitePath) == j8osm.ProcessState.Break)
-                                    return j8osm.ProcessState.Break;
+                                try
+                                {
+                                    if (ProcessCurrentSite(sitePath) == j8osm.ProcessState.Break)
+                                        return j8osm.ProcessState.Break;
+                                }
+                                finally
+                                {
+                                    hw.FolderOptions.CreateRootFolder = createRootFolder;
+                                }
                             }
                             else
                             {
@@ -166,7 +174,7 @@ namespace EvriBex
                             // Skipping the root URL length plus one also drops the separator after
                             // the root. With a 20 character root, the relative path starts at
                             // index 21.
-                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
@@ -437,7 +445,7 @@ namespace EvriBex
                         KSsPu = web.__na125081a0ea7a5c88b26f709();
                         if (nv(drDtpZ))
                         {
-                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {

@@ -298,18 +298,14 @@ namespace ListExport
                                     // operator are written.
                                     if (subRule.Operator == ExportStrings.NoValueOperator1() || subRule.Operator == ExportStrings.NoValueOperator2())
                                     {
-                                        // This branch and the other non-contains branches in this
-                                        // method use subRule.Relation directly, so the relation
-                                        // suffix added above is applied only in the contains
-                                        // branches.
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + rule.SubRules.InternalName + ExportStrings.OperatorPrefix() +
+                                        condition = relation + ExportStrings.FieldStart() + rule.SubRules.InternalName + ExportStrings.OperatorPrefix() +
                                               rule.SubRules.Operator;
                                     }
                                     else if (subRule.Operator == ExportStrings.StartsWithOperator())
                                     {
                                         // Starts-with becomes a match against the value followed
                                         // by a wildcard.
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
                                              FieldNameResolver.ValueFormatter.Format(
                                                  subRule.Value + ExportStrings.Wildcard());
                                     }
@@ -317,7 +313,7 @@ namespace ListExport
                                     {
                                         // Ends-with becomes a match against a wildcard followed by
                                         // the value.
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
                                              FieldNameResolver.ValueFormatter.Format(
                                                  ExportStrings.Wildcard() + subRule.Value);
                                     }
@@ -368,7 +364,7 @@ namespace ListExport
                                     {
                                         // Exclusion negates the field start and matches the value
                                         // wrapped in the exclusion prefix and suffix.
-                                        condition = subRule.Relation + ExportStrings.NegatedFieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
+                                        condition = relation + ExportStrings.NegatedFieldStart() + subRule.InternalName + ExportStrings.MatchOperator() +
                                           FieldNameResolver.ValueFormatter.Format(
                                                 ExportStrings.ExcludePrefix() + subRule.Value + ExportStrings.ExcludeSuffix());
                                     }
@@ -379,20 +375,20 @@ namespace ListExport
                                         // DateTime.MinValue, and the condition is built with that
                                         // date rather than being skipped. The value is read as UTC
                                         // in the invariant culture, and only the date part is
-                                        // kept. The DateTime is concatenated through its
-                                        // current-culture ToString.
+                                        // kept. The DateTime is written through its
+                                        // invariant-culture ToString.
                                         System.DateTime.TryParse(subRule.Value, CultureInfo.InvariantCulture,
                                             DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                             out dateValue);
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
-                                              ExportStrings.DateValuePrefix() + dateValue.Date + ExportStrings.DateValueSuffix();
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
+                                              ExportStrings.DateValuePrefix() + dateValue.Date.ToString(CultureInfo.InvariantCulture) + ExportStrings.DateValueSuffix();
                                     }
                                     else if (subRule.Type == ExportStrings.NumberType() || subRule.Type == ExportStrings.NumberType2())
                                     {
                                         // Number values are written raw, without ValueFormatter,
                                         // so the text the user entered goes straight into the
                                         // condition.
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
                                               ExportStrings.Separator() + subRule.Value;
                                     }
                                     else if (subRule.DisplayName.ToLower() == ExportStrings.FileNameField() && subRule.Type == ExportStrings.TextType())
@@ -404,13 +400,13 @@ namespace ListExport
                                         {
                                             subRule.Value = subRule.Value + ExportStrings.DefaultExtension();
                                         }
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
                                               ExportStrings.Separator() +
                                               FieldNameResolver.ValueFormatter.Format(subRule.Value);
                                     }
                                     else
                                     {
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
                                               ExportStrings.Separator() +
                                               FieldNameResolver.ValueFormatter.Format(subRule.Value);
                                     }
@@ -665,7 +661,7 @@ namespace ListExport
                                             DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                             out dateValue);
                                         condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() + subRule.Operator +
-                                               ExportStrings.DateValuePrefix() + dateValue.Date + ExportStrings.DateValueSuffix();
+                                               ExportStrings.DateValuePrefix() + dateValue.Date.ToString(CultureInfo.InvariantCulture) + ExportStrings.DateValueSuffix();
                                     }
                                     else if (subRule.Type == ExportStrings.NumberType() || subRule.Type == ExportStrings.NumberType2() || subRule.Type == ExportStrings.ExtraName())
                                     {
@@ -690,10 +686,9 @@ namespace ListExport
                                     else if (subRule.Type == ExportStrings.BooleanType())
                                     {
                                         // Boolean values are normalized to the on or off flag, and
-                                        // unrecognized text becomes empty. This branch uses
-                                        // subRule.Relation, so the relation suffix is not applied.
+                                        // unrecognized text becomes empty.
                                         string flagValue = NormalizeFlagValue(subRule.Value);
-                                        condition = subRule.Relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() +
+                                        condition = relation + ExportStrings.FieldStart() + subRule.InternalName + ExportStrings.OperatorPrefix() +
                                                subRule.Operator + ExportStrings.Separator() +
                                               FieldNameResolver.ValueFormatter.Format(flagValue);
                                     }

@@ -272,7 +272,11 @@ namespace ExportTasks
                 // value for this item.
                 if (!task.ExportSettings.nDxSL.agr.ImportTopLevelOnly && !task.ExportSettings.nDxSL.agr.ImportWithFolderStructure && !task.ExportSettings.nDxSL.agr.ImportFolderStructureOnly && !task.ExportSettings.nDxSL.agr.DoNotImportAnyContent && !string.IsNullOrEmpty(task.ExportSettings.nDxSL.ags))
                 {
-                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.nDxSL.ags.Trim(), zp.__naca6d4e37debfe7d592652fd());
+                    subFolder = await task.Context.GetItemValueAsync(task.ExportSettings.nDxSL.ags.Trim(), Convert.ToInt64(zo.__n75d6f53eed260574c386292f()));
+                    if (FileExporter.IsUnsafeRelativePath(subFolder.TrimStart(new char[1] { '\\' })))
+                    {
+                        throw new InvalidOperationException();
+                    }
                 }
                 if (subFolder != "")
                 {
@@ -577,9 +581,9 @@ namespace ExportTasks
                     {
                         using (ZipArchive archive = ZipFile.OpenRead(path))
                         {
-                            // This match uses Contains, not equality, so any entry whose full name
-                            // includes entryName counts as existing.
-                            entry = archive.Entries.FirstOrDefault((ZipArchiveEntry x) => x.FullName.Contains(entryName));
+                            // Matched by the whole entry name, as ContainsEntry does, so only an
+                            // entry with exactly this name counts as existing.
+                            entry = archive.Entries.FirstOrDefault((ZipArchiveEntry x) => string.Equals(x.FullName, ZipArchiveWriter.NormalizeEntryName(entryName), StringComparison.InvariantCultureIgnoreCase));
                         }
                         exists = entry != null;
                     }

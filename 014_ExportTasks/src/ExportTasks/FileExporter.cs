@@ -112,12 +112,12 @@ namespace ExportTasks
                 }
                 else if(this.Settings.CurrentItem.agr.ImportTopLevelOnly)
                 {
-                    string parentWeb = await this.tf.RpBinZ();
-                    // Removing the parent web prefix and any trailing '/' leaves a relative path.
-                    // Its comparison form depends on the item type below: folders compare a
-                    // decoded absolute URL against KSsPu, other items compare against the parent's
-                    // own path.
-                    string relativeWebUrl = (await this.tf.__n3a21fcf66279c01ec0056d00())?.Replace(parentWeb, string.Empty).TrimEnd(new char[] { '/' });
+                    // Removing the last segment (the item name) and any trailing '/' leaves the
+                    // parent's path. Its comparison form depends on the item type below: folders
+                    // compare a decoded absolute URL against KSsPu, other items compare against
+                    // the parent's own path.
+                    string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                    relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     if (this.Settings.CurrentItem.HwngGZ == ExportTasks.SharePointListExporter.ItemType.Folder)
                     {
                         // The relative path is resolved against the site URL and URL-decoded, so
@@ -151,8 +151,8 @@ namespace ExportTasks
 
                 if (ExportTasks.SharePointListExporter.TaskSettings.FolderMetadataRules.Count > 0)
                 {
-                    string parentWeb = await this.tf.RpBinZ();
-                    string relativeWebUrl = (await this.tf.__n3a21fcf66279c01ec0056d00())?.Replace(parentWeb, string.Empty).TrimEnd(new char[] { '/' });
+                    string relativeWebUrl = await this.tf.__n3a21fcf66279c01ec0056d00();
+                    relativeWebUrl = relativeWebUrl?.Substring(0, relativeWebUrl.LastIndexOf('/') + 1).TrimEnd(new char[] { '/' });
                     // An item whose relative URL appears in ExtraColumnsList is excluded without
                     // any status or counter change.
                     if (this.Settings.ExtraColumnsList.Contains(relativeWebUrl))
@@ -198,6 +198,7 @@ namespace ExportTasks
                 this.ResultInfo.ahe = App.Resources.StringTable.ReadText314();
                 this.ResultInfo.xmw2z = exception.Message;
                 Diagnostics2.DiagnosticLogger.__n11f437edcd80159c3002a383().WriteError(this.LogGuid, App.Resources.StringTable.ReadText312(), App.Resources.StringTable.ReadText331(), new string[] { exception.Message });
+                canExport = false;
             }
             return canExport;
         }
@@ -302,6 +303,7 @@ namespace ExportTasks
                 );
 
                 string webDirectory = string.Empty;
+                string columnDirectory = null;
                 this.exportFolder = string.Empty;
                 string baseFolder = this.SourceKey;
                 // Everything after parentWeb's length, trimmed of slashes, is taken as the item's
@@ -350,7 +352,8 @@ namespace ExportTasks
                 // lookup.
                 if (string.IsNullOrWhiteSpace(webDirectory) && !string.IsNullOrEmpty(this.Settings.CurrentItem.ags))
                 {
-                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), await this.tf.__naca6d4e37debfe7d592652fd());
+                    webDirectory = await this.ExportContext.GetItemValueAsync(this.Settings.CurrentItem.ags.Trim(), System.Convert.ToInt64(this.tf.__n75d6f53eed260574c386292f()));
+                    columnDirectory = webDirectory;
                 }
 
                 Diagnostics2.DiagnosticLogger.__n280f089b980c4d8c15c495e0
@@ -383,6 +386,12 @@ namespace ExportTasks
                     webDirectory = string.Empty;
                 }
                 
+                // A column value that is still in use must stay inside the base folder.
+                if (!string.IsNullOrEmpty(webDirectory) && webDirectory == columnDirectory && IsUnsafeRelativePath(webDirectory))
+                {
+                    throw new System.InvalidOperationException();
+                }
+
                 // An empty webDirectory means the base folder itself. Path.Combine is skipped
                 // there so no trailing separator is added.
                 this.exportFolder = string.IsNullOrEmpty(webDirectory)
@@ -440,6 +449,22 @@ namespace ExportTasks
             }
         }
         
+        internal static bool IsUnsafeRelativePath(string path)
+        {
+            if (System.IO.Path.IsPathRooted(path))
+            {
+                return true;
+            }
+            foreach (string segment in path.Split('/', '\\'))
+            {
+                if (segment.Trim(' ', '.').Length == 0 && segment.Contains(".."))
+                {
+                    return true;
+                }
+            }
+            return false;
+        }
+
         protected override async System.Threading.Tasks.Task ExecuteAsync()
         {
             try
@@ -451,7 +476,7 @@ namespace ExportTasks
                 
                 // With packaging enabled, a subfolder named after this session's GUID is created
                 // inside the attachment folder first.
-                if (ExportTasks.SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging)
+                if (ExportTasks.SharePointListExporter.TaskSettings.CompressionSettings.EnablePackaging && ExportTasks.SharePointListExporter.TaskSettings.CompressionSettings.EnableAttachmentPackaging)
                 {
                     FileSystem.LongPathFile2.CreateDirectory(System.IO.Path.Combine(this.exportFolder, this.SessionGuid.ToString()));
                 }

@@ -88,7 +88,7 @@ namespace App.Migration
                                             Logging.ExportLogger.GetInstance().WriteToLog(Strings.LogSourceExport(), Strings.LogRollupOverwrite(), rollUpEx.Message);
                                         }
                                     }
-                                    else
+                                    else if (bolExpStatus)
                                     {
                                         strBaseErrMsg = "";
                                         if (SiteSettings.IsVersioningEnabled())
@@ -370,7 +370,7 @@ namespace App.Migration
                                         itemsRead += itemSize;
                                         itemSuccess++;
                                     }
-                                    else
+                                    else if (bolExpStatus)
                                     {
                                         strBaseErrMsg = "";
                                         // The target folder is looked up from the parent folder's
@@ -536,7 +536,7 @@ namespace App.Migration
 
             // The template's approval setting is used only when BuildApprovalStatusSuffix returned
             // no detail.
-            if (approvalDetail == "")
+            if (approvalDetail == "" && ColumnMappingTemplate != null)
             {
                 string approvalKey = "";
                 switch (ColumnMappingTemplate.MetadataSettings.FileContentApprovalStatus)
@@ -713,7 +713,7 @@ namespace App.Migration
                                 // root folder, the source unique ID, the source ID, the folder URL
                                 // and the suffix. The same values go to ReserveItemId in the
                                 // client-model branch below.
-                                byte[] buffer = Encoding.UTF8.GetBytes(string.Format(Strings.ReserveIdRequestFormat(), targetItem.GetWeb().GetId(), targetItem.GetList().GetRootFolderUrl(), sourceItem.GetProperties()[Strings.UniqueIdKey()], sourceItem.GetProperties()[Strings.IdKey()], folderUrl, Strings.RequestSuffix()));
+                                byte[] buffer = Encoding.UTF8.GetBytes(string.Format(Strings.ReserveIdRequestFormat(), targetItem.GetWeb().GetId(), System.Security.SecurityElement.Escape(targetItem.GetList().GetRootFolderUrl()), sourceItem.GetProperties()[Strings.UniqueIdKey()], sourceItem.GetProperties()[Strings.IdKey()], System.Security.SecurityElement.Escape(folderUrl), Strings.RequestSuffix()));
                                 int remaining = buffer.Length;
                                 request.ContentLength = remaining;
                                 requestStream = request.GetRequestStream();

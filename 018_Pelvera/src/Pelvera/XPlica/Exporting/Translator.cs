@@ -135,7 +135,7 @@ namespace Pelvera.XPlica.Exporting
                                         // condition stays empty and no term is added.
                                         if (DateTime.TryParse(subRule.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out date))
                                         {
-                                            condition = subRule.Relation + ExportStrings.FieldOpen() + subRule.InternalName + ExportStrings.FieldOperatorSeparator() + subRule.Operator + ExportStrings.DateValuePrefix() + date.Date.ToString() + ExportStrings.ClosingSuffix();
+                                            condition = subRule.Relation + ExportStrings.FieldOpen() + subRule.InternalName + ExportStrings.FieldOperatorSeparator() + subRule.Operator + ExportStrings.DateValuePrefix() + date.Date.ToString(CultureInfo.InvariantCulture) + ExportStrings.ClosingSuffix();
                                         }
                                     }
                                     else if (subRule.Type == ExportStrings.NumberType() || subRule.Type == ExportStrings.CurrencyType())
@@ -336,7 +336,7 @@ namespace Pelvera.XPlica.Exporting
                                         DateTime date = DateTime.MinValue;
                                         if (DateTime.TryParse(subRule.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out date))
                                         {
-                                            condition = relation + ExportStrings.FieldOpen() + subRule.InternalName + ExportStrings.FieldOperatorSeparator() + subRule.Operator + ExportStrings.DateValuePrefix() + date.Date.ToString() + ExportStrings.ClosingSuffix();
+                                            condition = relation + ExportStrings.FieldOpen() + subRule.InternalName + ExportStrings.FieldOperatorSeparator() + subRule.Operator + ExportStrings.DateValuePrefix() + date.Date.ToString(CultureInfo.InvariantCulture) + ExportStrings.ClosingSuffix();
                                         }
                                     }
                                     else if (subRule.Type == ExportStrings.NumberType() || subRule.Type == ExportStrings.CurrencyType())
@@ -558,6 +558,7 @@ namespace Pelvera.XPlica.Exporting
                     ItemTokenExists = true;
                     DataRow[] dataRows = null;
                     var dataRowStringValue = "";
+                    modifiedByFilter = string.Empty;
                     // The status is refreshed before Exists is read, so the check reflects the
                     // current state.
                     resultRules.ResetStatus();
@@ -582,8 +583,8 @@ namespace Pelvera.XPlica.Exporting
                     else
                         dataRowStringValue = DateTime.MinValue.ToString();
 
-                    // The modified-by field is set only when a log row is read, so it can still
-                    // hold a value from an earlier call.
+                    // The modified-by field is cleared above and set only when a log row is
+                    // read, so a value from an earlier call is never used.
                     if (!string.IsNullOrEmpty(modifiedByFilter))
                     {
                         ItemToken = ItemToken.Replace(ExportStrings.ModifiedIncrementToken(), ExportStrings.DateTokenStart() + dataRowStringValue + ExportStrings.ModifiedByFilterPart() + modifiedByFilter);
@@ -656,6 +657,7 @@ namespace Pelvera.XPlica.Exporting
                 {
                     DataRow[] dataRows = null;
                     var dataRowStringValue = "";
+                    modifiedByFilter = string.Empty;
                     ItemTokenExists = true;
                     resultRules.ResetStatus();
                     if (resultRules.Exists)

@@ -50,8 +50,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         SetFSObjType(targetItem, XPlicaListManagement15.br.lb());
 
                         // Batch mode is switched on only for version families above Online. It is
-                        // switched off again only in the success branch of the finally block, so a
-                        // failed save leaves it on.
+                        // switched off again in both branches of the finally block, so a failed save
+                        // does not leave it on.
                         if (targetItem.Context().Version.GetVersionFamily() > Pelvera.SharePoint.Remoting.SPVersionFamily.SPVersionFamily_Online)
                         {
                             targetItem.Context().RequestManager.SetBatchMode(true);
@@ -129,6 +129,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     if (!isImportSuccess)
                     {
+                        if (isBatchupdateEnabled)
+                        {
+                            targetItem.Context().RequestManager.SetBatchMode(false);
+                        }
                         _actionStatusIndex = -3;
                         _actionResult = -800;
                         _actionStatus = XPlicaListManagement15.br.lm();
@@ -293,9 +297,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 newTitle = item.Title;
                                 item.ResetStatus();
                                 // Two things lead to the first branch: a successful metadata
-                                // update, and the Overwrite option. Every other case, including a
-                                // failed metadata update, takes the second branch, which still
-                                // records result 1.
+                                // update, and the Overwrite option. A successful update without
+                                // Overwrite takes the second branch, which records result 1; a
+                                // failed update keeps the failure its update recorded.
                                 if (metadataUpdate && _taskSettings.ItemOptions.Option == Pelvera.XPlica.Exporting.Model.ItemOptions.ExistingItemSettingsOptions.Overwrite)
                                 {
                                     _actionRemarks = "";
@@ -329,7 +333,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(XPlicaListManagement15.br.bmc(), XPlicaListManagement15.br.bqo(), exc.Message);
                                     }
                                 }
-                                else
+                                else if (metadataUpdate)
                                 {
                                     _actionRemarks = "";
 
@@ -587,7 +591,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 // This branch records result 1 and also increments
                                 // _entryItemErrors.
-                                if (UpdateMetadataValuesForFolderItem(item, sourceItem, absoluteSourceFilePath, hasUnique, out _actionDestinationFileVersion, out _actionFileSize) && _taskSettings.ItemOptions.Option == Pelvera.XPlica.Exporting.Model.ItemOptions.ExistingItemSettingsOptions.Overwrite)
+                                bool folderUpdate = UpdateMetadataValuesForFolderItem(item, sourceItem, absoluteSourceFilePath, hasUnique, out _actionDestinationFileVersion, out _actionFileSize);
+                                if (folderUpdate && _taskSettings.ItemOptions.Option == Pelvera.XPlica.Exporting.Model.ItemOptions.ExistingItemSettingsOptions.Overwrite)
                                 {
                                     _actionStatusIndex = 5;
 
@@ -602,7 +607,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     _fileVersionsExported++;
                                     _entryItemErrors++;
                                 }
-                                else
+                                else if (folderUpdate)
                                 {
 
                                     _actionRemarks = "";
