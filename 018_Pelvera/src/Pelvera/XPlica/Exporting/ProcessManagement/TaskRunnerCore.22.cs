@@ -495,6 +495,17 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     targetFile = resultFile;
                 }
             }
+            else
+            {
+                if (stream != null)
+                {
+                    stream.Close();
+                }
+                if (response != null)
+                {
+                    response.Close();
+                }
+            }
             return flag;
         }
         #endregion
