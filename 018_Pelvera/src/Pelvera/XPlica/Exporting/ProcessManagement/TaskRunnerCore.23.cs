@@ -486,8 +486,6 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                     else
                                                         this._actionRemarks = VWAXPlicaListManagement15.br.bhg();
                                                 }
-
-                                                this.TrackImportProcess();
                                             }
                                         }
                                     }
@@ -685,7 +683,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         this._x64updater = new VWASOM.SPMetadataRemoteUpdater(this._destinationPath, destination.GetSiteCollectionUrl(), destinationJSRemoteUpdater, destination.GetVersion());
                                     }
 
-                                    this._entryWebIgnored++;
+                                    if (webIsExists)
+                                        this._entryWebIgnored++;
                                 }
                             }
                             else
