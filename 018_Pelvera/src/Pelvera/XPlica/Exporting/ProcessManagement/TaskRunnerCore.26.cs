@@ -32,7 +32,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             bool isViewDeleted = false;
             int count = 0;
-            // count may grow by more than one for a single source field when its display name and
+            // count grows by at most one for a single source field, even when its display name and
             // several mapped destination names all exist in the destination list.
             foreach (SPField field in sourceView.ViewFields)
             {
@@ -112,6 +112,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         if (_destinationList.Fields.GetByTitle(destFieldName) != null)
                         {
                             count++;
+                            break;
                         }
                     }
                 }
