@@ -353,7 +353,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         switch (field.Type)
                         {
                             case Constants.MetadataColumn.UserMulti:
-                                folder.RegisterUserField(field.DisplayName);
+                                folder.RegisterUserField(field.InternalName);
                                 break;
                             case Constants.MetadataColumn.DateTime:
                             case Constants.MetadataColumn.Date:
@@ -724,6 +724,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             else if (field.Type == Constants.MetadataColumn.MultiChoice)
                                             {
                                                 metadataValues = metadataValue.Split(new string[] { Constants.NewLine }, StringSplitOptions.RemoveEmptyEntries);
+                                            }
+                                            else
+                                            {
+                                                metadataValues = new string[] { metadataValue };
                                             }
                                             foreach (string metadata in metadataValues)
                                             {
