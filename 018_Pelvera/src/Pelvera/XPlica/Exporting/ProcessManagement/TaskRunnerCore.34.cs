@@ -309,8 +309,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         StringCollection cf = _listCache.ChoiceFields[field];
                                         string[] temp = null;
                                         // For the single-choice type, a value without the wrapper
-                                        // leaves temp null. The foreach then throws, and the catch
-                                        // logs that without stopping the loop.
+                                        // is taken as a single option.
                                         if (columnValue.StartsWith(XPlicaListManagement15.br.apq()) && columnValue.EndsWith(XPlicaListManagement15.br.apq()))
                                         {
                                             temp = RpcText.SplitRpcMultiValueString(columnValue);
@@ -318,6 +317,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         else if (field.Type == XPlicaListManagement15.br.ajj())
                                         {
                                             temp = columnValue.Split(new string[] { XPlicaListManagement15.br.ave() }, StringSplitOptions.RemoveEmptyEntries);
+                                        }
+                                        else
+                                        {
+                                            temp = new string[] { columnValue };
                                         }
 
                                         foreach (string t in temp)
@@ -544,8 +547,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     var sourceCultureInfo = new System.Globalization.CultureInfo(this._sourceList.Locale, false);
                     // Invariant date and time patterns are in force while folder values are
-                    // assigned. The finally block restores the configured patterns but does not
-                    // restore DateTimeKind.
+                    // assigned. The finally block restores the configured patterns and switches
+                    // DateTimeKind back to UTC.
                     _destinationList.DateFormat = CultureInfo.InvariantCulture.DateTimeFormat.ShortDatePattern;
                     _destinationList.TimeFormat = CultureInfo.InvariantCulture.DateTimeFormat.LongTimePattern;
                     _destinationList.DateTimeKind = System.DateTimeKind.Local;
@@ -588,6 +591,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 _destinationList.DateFormat = _taskSettings.Lookup.DateFormat;
                 _destinationList.TimeFormat = _taskSettings.Lookup.TimeFormat;
+                _destinationList.DateTimeKind = System.DateTimeKind.Utc;
                 _destinationList.UserIDQueryType = _taskSettings.Lookup.MetadataUserIDQueryType;
             }
             return string.Empty;
