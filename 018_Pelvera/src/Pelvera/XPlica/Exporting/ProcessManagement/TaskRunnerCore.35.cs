@@ -604,9 +604,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             break;
                         case SystemDateUpdateOptions.Specified:
                             discussionBoardLastUpdatedDate = _columnMappingSettings.MetadataSettings.DiscussionBoardLastUpdatedDate;
-                            // Unlike the other overload, a fixed date is parsed with the lookup
-                            // date and time format when one is set. The same text can therefore
-                            // succeed in one overload and fail in the other.
+                            // As in the other overload, a fixed date is parsed with the current
+                            // culture, so the same text gives the same result in both overloads.
                             string strDateTime = _taskSettings.Lookup.DateFormat + br.acz() + _taskSettings.Lookup.TimeFormat;
 
                             try
@@ -617,7 +616,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 }
                                 else
                                 {
-                                    _discussionLastUpdatedTime = DateTime.ParseExact(discussionBoardLastUpdatedDate, strDateTime.Trim(), CultureInfo.InvariantCulture);
+                                    _discussionLastUpdatedTime = DateTime.Parse(discussionBoardLastUpdatedDate, CultureInfo.CurrentCulture);
                                 }
                             }
                             catch (Exception ex)
