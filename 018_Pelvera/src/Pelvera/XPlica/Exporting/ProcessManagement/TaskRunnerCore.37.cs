@@ -312,7 +312,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             // source web. If nothing is found there, the login stays equal to name.
             if (isFromSource)
             {
-                var sourceUserAttributes = _sourceList.GetParentWeb().GetUserProperties(userName, UserIDQueryType.FullName, false);
+                var sourceUserAttributes = _sourceList.GetParentWeb().GetUserProperties(userName, UserIDQueryType.UserIDInfo, false);
                 if (sourceUserAttributes != null && sourceUserAttributes.Count > 0)
                 {
                     _userLogin = sourceUserAttributes[EXPORT_PROCESS_INFO_ACCOUNTNAME].ToString();
