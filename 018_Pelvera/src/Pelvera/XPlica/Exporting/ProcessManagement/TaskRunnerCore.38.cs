@@ -42,9 +42,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         userDomain = Value.Substring(Value.LastIndexOf('|') + 1);
                     }
                     // Splitting on a backslash always gives at least two parts, so this branch
-                    // always runs and replaces any value from the '|' branch above with the whole
+                    // runs whenever the '|' branch above does not, and takes the whole
                     // text before the first backslash.
-                    if (userValue.Length > 1)
+                    else if (userValue.Length > 1)
                     {
                         userDomain = userValue[0];
                     }
