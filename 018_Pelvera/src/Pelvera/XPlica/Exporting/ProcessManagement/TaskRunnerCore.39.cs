@@ -547,11 +547,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                     }
 
-                    // The discussion last-updated date is added to SystemDateUpdateType without
-                    // setting UpdateSystemDates. So if it is the only date requested, UpdateType
-                    // stays without the dates flag.
+                    // The discussion last-updated date is added to SystemDateUpdateType and also
+                    // sets UpdateSystemDates, so it is applied even when it is the only date
+                    // requested.
                     if (this._columnMappingSettings.MetadataSettings.ImportDiscussionBoardLastUpdatedDate == true)
                     {
+                        metadataDetails.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
                         metadataDetails.SystemDateUpdateType |= SPSystemDateUpdateType.DiscussionLastUpdated;
                         if (this._discussionLastUpdatedUtc.CompareTo(DateTime.MinValue) == 0)
                         {
@@ -644,7 +645,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         metadataDetails.Comment = this._contentApprovalStatusComment;
                     }
 
-                    // Unlike the list-item builder, the discussion last-updated setting alone is
+                    // As in the list-item builder, the discussion last-updated setting alone is
                     // enough to set UpdateSystemDates here.
                     if (this._columnMappingSettings.MetadataSettings.ImportFolderCreatedDate || this._columnMappingSettings.MetadataSettings.ImportFolderModifiedDate
                         || this._columnMappingSettings.MetadataSettings.ImportDiscussionBoardLastUpdatedDate == true)
