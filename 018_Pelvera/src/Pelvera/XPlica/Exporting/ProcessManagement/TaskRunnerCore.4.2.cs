@@ -945,13 +945,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                 {
                                     if (dstspWeb == null)
                                     {
-                                        // This branch clears the source URL even though it is the
-                                        // destination web that is null, so the next row reconnects
-                                        // the source side.
-                                        previousSourceUrl = string.Empty;
+                                        // The destination URL is cleared so the next row is forced
+                                        // to try the destination connection again.
+                                        previousDestinationUrl = string.Empty;
                                         statusCode = -700;
                                         failurereason = destinationFailureReason;
-                                        reason = Constant.CONST_EXCEPTION_SOURCE_CONNECTION_FAILED;
+                                        reason = Constant.CONST_EXCEPTION_DESTINATION_CONNECTION_FAILED;
                                         SPSiteAuthenticationfaileDuetoException();
                                         UpdateStatus();
                                         reason = Constant.CONST_EXCEPTION_MSG_NO_REASON_REPORTED;
