@@ -204,6 +204,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         catch (Exception exception)
                                         {
                                             bIgnoredUpdate = true;
+                                            _actionResult = -7;
+                                            _actionRemarks = exception.Message;
+                                            _actionStatus = "Error";
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog (XPlicaConstants.UnExpectedErrorLog, XplicaMsgCodes.GetMessage ("ERR895"), exception.Message);
                                         }
                                         finally
@@ -459,7 +462,12 @@ _newsFeedFolder, _newsFeedRelativeURL, destinationFolder, innerProcessIndex, doe
                                     }
                                     catch (Exception exception)
                                     {
+                                        bContinue = false;
                                         bIgnoredUpdate = true;
+                                        bIgnored = false;
+                                        _actionResult = -7;
+                                        _actionRemarks = exception.Message;
+                                        _actionStatus = "Error";
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog (XPlicaConstants.UnExpectedErrorLog, XplicaMsgCodes.GetMessage ("ERR895"), exception.Message);
                                     }
                                 }
@@ -544,7 +552,7 @@ _newsFeedFolder, _newsFeedRelativeURL, destinationFolder, innerProcessIndex, doe
 
                 // Only items that wrote something are recorded as imported and added to the file
                 // statistics.
-                if (!bIgnored)
+                if (!bIgnored && bContinue)
                 {
                     AddImportedItems(sourceItem.Url,
                     _actionTime, _taskHistoryPath, sourceItem.VersionID.ToString());
@@ -610,7 +618,8 @@ _newsFeedFolder, _newsFeedRelativeURL, destinationFolder, innerProcessIndex, doe
 
                             if (homeFolder != null)
                             {
-                                string homePageURL = homeFolder.Url.Substring(homeFolder.Url.LastIndexOf(("SitePages")) + 1);
+                                int sitePagesIndex = homeFolder.Url.LastIndexOf(("SitePages"));
+                                string homePageURL = sitePagesIndex >= 0 ? homeFolder.Url.Substring(0, sitePagesIndex) : homeFolder.Url;
                                 // The part of the source URL from "SitePages" onward is appended
                                 // to the prefix taken from the destination folder URL.
                                 targetContext.Web.RootFolder.WelcomePage = homePageURL + sourceWeb.WelcomePageUrl.Substring(sourceWeb.WelcomePageUrl.IndexOf(("SitePages")));
@@ -726,7 +735,10 @@ _newsFeedFolder, _newsFeedRelativeURL, destinationFolder, innerProcessIndex, doe
                     // can act on them. The second query then runs after the clear.
                     clientContext.Load (roleDefinition, d => d.BasePermissions);
                     clientContext.ExecuteQuery();
-                     roleDefinition.BasePermissions.ClearAll();
+                    BasePermissions basePermissions = roleDefinition.BasePermissions;
+                    basePermissions.ClearAll();
+                    roleDefinition.BasePermissions = basePermissions;
+                    roleDefinition.Update();
                     clientContext.ExecuteQuery();
                 }
                 isOk = true;
