@@ -481,7 +481,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                             clientContext.Load(list);
                             clientContext.Load(listItem);
+                            clientContext.Load(item);
                             clientContext.ExecuteQuery();
+                            bool wasCheckedOut = item.CheckOutType != CheckOutType.None;
 
                             SPListSettings destinationListSettings = new SPListSettings(_destinationList);
                             SPListSettings currentListSettings = new SPListSettings(list);
@@ -764,6 +766,21 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         // patch still reaches the steps below.
                                         clientContext.Load(listItem);
                                         clientContext.ExecuteQuery();
+
+                                        if (exceptionScope.HasException)
+                                        {
+                                            ErrorLog.ActiveErrorLogWriter.WriteToLog(SharepointStrings.alf(), SharepointStrings.biw(), SharepointStrings.bir(), exceptionScope.ErrorMessage);
+                                            if (checkoutUpdateNeeded && !wasCheckedOut)
+                                            {
+                                                clientContext.Load(item);
+                                                clientContext.ExecuteQuery();
+                                                if (item.CheckOutType != CheckOutType.None)
+                                                {
+                                                    item.UndoCheckOut();
+                                                    clientContext.ExecuteQuery();
+                                                }
+                                            }
+                                        }
                                     }
                                 }
                                 
