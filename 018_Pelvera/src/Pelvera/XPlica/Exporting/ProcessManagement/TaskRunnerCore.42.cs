@@ -87,9 +87,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             TrackListItemProcessCount();
 
             // Both folder and item rule evaluation are switched on here, even before any standard
-            // rule is added. Folders are migrated only when their rules are satisfied.
+            // rule is added. With no folder rules configured, folders are migrated only when their
+            // rules are satisfied.
             _taskSettings.FolderRuleSettings.ApplyMigrationCondition = true;
-            _taskSettings.FolderRuleSettings.MigrateIfRuleSatisfied = true;
+            if (_taskSettings.FolderMetadataRules.Count == 0)
+                _taskSettings.FolderRuleSettings.MigrateIfRuleSatisfied = true;
 
             _taskSettings.ItemRuleSettings.ApplyMigrationCondition = true;
 
