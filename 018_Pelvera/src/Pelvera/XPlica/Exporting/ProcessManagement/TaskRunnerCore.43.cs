@@ -54,8 +54,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 _doesMetadataFileExists = ResourcestringManager.VA704;
             }
-            // A failure in any template load is logged and the run goes on, so every setting after
-            // the failing one keeps its earlier value.
+            // A failure in any template load is logged and the method returns false, so the run
+            // does not go on with settings that were not loaded.
             try
             {
                 _userMappingSettings = UserMappingSettings.CreateInstance(_taskSettings.Lookup.UserTemplateName, true, false, false, false);
@@ -79,6 +79,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (Exception ex)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(ResourcestringManager.VA768, XPlicaProductInformation.ProductName, ex.Message);
+                return false;
             }
 
             //Read Batch File
