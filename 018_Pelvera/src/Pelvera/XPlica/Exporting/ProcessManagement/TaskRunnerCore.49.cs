@@ -79,15 +79,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     // save is therefore not retried for later entries that share
                                     // the same key.
                                     this._updatedReusableWorkflowTemplates.Add(wfb);
+                                    WorkflowDefinition previousDefinition = null;
                                     try
                                     {
                                         if (anyItems)
                                         {
-                                            // The delete is committed on its own. If the save
-                                            // below fails, the old definition is already gone and
-                                            // nothing takes its place.
+                                            // The delete is committed on its own. The old
+                                            // definition is loaded first so that, once deleted,
+                                            // it can be saved again if the save below fails.
+                                            WorkflowDefinition existingDefinition = deploymentService.GetDefinition(workflowBaseId);
+                                            et.Load(existingDefinition);
+                                            et.ExecuteQuery();
                                             deploymentService.DeleteDefinition(workflowBaseId);
                                             et.ExecuteQuery();
+                                            previousDefinition = existingDefinition;
                                         }
                                         WorkflowDefinition workflowDefinition = new WorkflowDefinition(et);
                                         workflowDefinition.Description = die.Description;
@@ -141,6 +146,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                     {
                                         // The failure is logged and the loop carries on with the
                                         // next definition.
+                                        if (previousDefinition != null)
+                                        {
+                                            this.RestoreWorkflowDefinition2013(et, deploymentService, previousDefinition);
+                                        }
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("Saving the ", "'workflow definition failed", new object[]
                                         {
                                         this.WorkflowDefinitionLabel,
@@ -156,6 +165,38 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             catch (Exception ex3)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("Saving the ", "'workflow definition failed", ex3.Message);
+            }
+        }
+
+        private void RestoreWorkflowDefinition2013(ClientRuntimeContext et, WorkflowDeploymentService deploymentService, WorkflowDefinition previous)
+        {
+            try
+            {
+                WorkflowDefinition restored = new WorkflowDefinition(et);
+                restored.Description = previous.Description;
+                restored.DisplayName = previous.DisplayName;
+                restored.Id = previous.Id;
+                restored.RestrictToType = previous.RestrictToType;
+                restored.Xaml = previous.Xaml;
+                foreach (var property in previous.Properties)
+                {
+                    restored.SetProperty(property.Key, property.Value);
+                }
+                Microsoft.SharePoint.Client.ClientResult<Guid> result = deploymentService.SaveDefinition(restored);
+                et.ExecuteQuery();
+                if (previous.Published)
+                {
+                    deploymentService.PublishDefinition(result.Value);
+                    et.ExecuteQuery();
+                }
+            }
+            catch (Exception ex)
+            {
+                ErrorLog.ActiveErrorLogWriter.WriteToLog("Saving the ", "'workflow definition failed", new object[]
+                {
+                this.WorkflowDefinitionLabel,
+                ex.Message
+                });
             }
         }
     }
