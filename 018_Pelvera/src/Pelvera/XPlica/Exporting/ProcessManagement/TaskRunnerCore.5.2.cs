@@ -857,7 +857,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             finally
             {
-                if (webWhereFolderExists != null)
+                if (webWhereFolderExists != null && !object.ReferenceEquals(webWhereFolderExists, sourceWS) && !object.ReferenceEquals(webWhereFolderExists, exportWS))
                 {
                     webWhereFolderExists.Dispose();
                     webWhereFolderExists = null;
