@@ -115,7 +115,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(@"SPListRunnerCore: BreakRoleInheritance - updated FetchPermissions Response in SP2013Compatibility environment");
 
-                                if (sourceRoleAssignments != null && itemHasUniquerole)
+                                if (sourceRoleAssignments != null)
                                 {
                                     ErrorLog.ActiveErrorLogWriter.WriteToLog(@"SPListRunnerCore: BreakRoleInheritance - Initatiated migration of item permissions bsed on Permission Radio Buuton");
 
