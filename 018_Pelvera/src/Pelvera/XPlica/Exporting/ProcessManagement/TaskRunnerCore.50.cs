@@ -430,7 +430,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 										// Reusable definitions keep their start options under
 										// separate property names, so the Reusable branch reads a
 										// different set of keys from the List branch.
-										if (Convert.ToBoolean(
+										if (wfDefinition.Properties.ContainsKey(
+											    WorkflowConstants.ReusableDefinitionAttr) &&
+										    Convert.ToBoolean(
 											wfDefinition.Properties[
 												WorkflowConstants
 													.ReusableDefinitionAttr]))
