@@ -331,7 +331,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             if (!String.IsNullOrEmpty(value))
                                             {
                                                 _metadataRuleRow[metaDataField.InternalColumnName + "_XPlicaValue"] =
-                                                    Convert.ToDouble(double.Parse(value), CultureInfo.InvariantCulture);
+                                                    Convert.ToDouble(double.Parse(value, CultureInfo.InvariantCulture), CultureInfo.InvariantCulture);
                                             }
                                             else
                                             {
@@ -343,7 +343,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             if (!String.IsNullOrEmpty(value))
                                             {
                                                 _metadataRuleRow[metaDataField.InternalColumnName + "_XPlicaValue"] =
-                                                    Convert.ToDouble(double.Parse(value), CultureInfo.InvariantCulture);
+                                                    Convert.ToDouble(double.Parse(value, CultureInfo.InvariantCulture), CultureInfo.InvariantCulture);
                                             }
                                             else
                                             {
@@ -521,10 +521,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             if (!String.IsNullOrEmpty(value))
                                             {
                                                 // The raw metadata is read again here instead of the
-                                                // converted text, and it is parsed with the current
+                                                // converted text, and it is parsed with the invariant
                                                 // culture.
                                                 _metadataRuleRow[metaDataField.InternalColumnName + "_XPlicaValue"] =
-                                                    Convert.ToDouble(double.Parse(folder.Metadata[metaDataField.InternalColumnName].ToString()), CultureInfo.InvariantCulture);
+                                                    Convert.ToDouble(double.Parse(folder.Metadata[metaDataField.InternalColumnName].ToString(), CultureInfo.InvariantCulture), CultureInfo.InvariantCulture);
                                             }
                                             else
                                             {
@@ -535,7 +535,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                         {
                                             if (!String.IsNullOrEmpty(value))
                                             {
-                                                // Unlike the file version, this parses with the
+                                                // Like the file version, this parses with the
                                                 // invariant culture, so "1.5" reads as one and a
                                                 // half on any machine, and a comma decimal separator
                                                 // does not.
