@@ -298,14 +298,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         {
                             this.keyFieldValues = new NameValueCollection();
                             // Key field names come as a comma-separated list. Each one is trimmed
-                            // when it is added, but the untrimmed name is used to resolve it and
-                            // in the log message, so "Title, Code" passes " Code" to
-                            // ResolveKeyField.
+                            // when it is added and when it is resolved, but the untrimmed name is
+                            // used in the log message.
                             string[] fieldNames = this.keyFieldNames.Split(new char[] { ',' });
                             foreach (string fieldName in fieldNames)
                             {
                                 this.AddKeyField(fieldName.Trim());
-                                this.ResolveKeyField(source, fieldName);
+                                this.ResolveKeyField(source, fieldName.Trim());
                                 // A field that is missing or has no value stops the loop at the
                                 // first failure. The item is logged as failed with code -700 and
                                 // collected values are cleared.
@@ -523,7 +522,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             targetNode = this.FindTargetSiteNode(childNode, destination);
                             if (targetNode != null)
                             {
-                                this.ExportSiteNodes(childNode, destination, ref sourceInfo, ref targetInfo, ref statusInfo, ref messageInfo);
+                                this.ExportSiteNodes(childNode, targetNode, ref sourceInfo, ref targetInfo, ref statusInfo, ref messageInfo);
                             }
                             else
                             {
@@ -890,7 +889,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                 this.sizeLog = this.currentSize.ToString();
                                                 this.exportedVersionCount++;
                                                 this.totalExportedSize += this.currentSize;
-                                                this.SetHistoryKeys(this.history, version.Id(), version.Id());
+                                                this.SetHistoryKeys(this.history, source.UniqueId(), version.Id());
                                                 // The target item is passed by reference, so each
                                                 // version is written onto the item the previous
                                                 // write produced or found.
