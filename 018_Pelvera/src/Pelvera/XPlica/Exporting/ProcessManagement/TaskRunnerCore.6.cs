@@ -373,18 +373,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                                         string sourceRoleBinding =
                                                             roleNode.Attributes[MessageResource.name].Value;
 
-                                                        // Source and Destination are comma-separated lists
-                                                        // compared without trimming. For "Read, Contribute"
-                                                        // the second entry is " Contribute" with a leading
-                                                        // space, so it matches only that exact text,
-                                                        // ignoring case.
+                                                        // Source and Destination are comma-separated lists.
+                                                        // Each entry is trimmed before it is compared,
+                                                        // ignoring case, or looked up.
                                                         foreach (MappingPermissions roleMapping in _permissionMappingSettings.PermissionsMapping.PermissionsList)
                                                         {
                                                             foreach (string source in roleMapping.Source.Split(','))
                                                             {
-                                                                if (String.Equals(source, sourceRoleBinding, StringComparison.InvariantCultureIgnoreCase))
+                                                                if (String.Equals(source.Trim(), sourceRoleBinding, StringComparison.InvariantCultureIgnoreCase))
                                                                 {
-                                                                    foreach (string destination in roleMapping.Destination.Split(','))
+                                                                    foreach (string destination in Array.ConvertAll(roleMapping.Destination.Split(','), d => d.Trim()))
                                                                     {
                                                                         // Existence and Hidden are checked on the cached
                                                                         // _destinationWeb role list. The binding itself is
