@@ -355,12 +355,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 {
                     if (!_taskType.Contains(Constants.BulkExport))
                     {
-                        // The format string begins with {0}, the delimiter, so every data row
-                        // starts with an extra empty field that the header row written by
-                        // CreateTaskActivityPersistance does not have; a reader that matches
-                        // columns by position sees each value one column to the right of its
-                        // header.
-                        _activityLogWriter.WriteLine("{0}{1}{2}{3}{4}{5}{6}{7}{8}{9}{10}{11}{12}{13}{14}{15}",
+                        // The format string places {0}, the delimiter, between the fields, so
+                        // every data row lines up with the header row written by
+                        // CreateTaskActivityPersistance.
+                        _activityLogWriter.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}{0}{10}{0}{11}{0}{12}{0}{13}{0}{14}{0}{15}",
                     delimiter, StringFormat.DoubleQuotes(_actionTime), StringFormat.DoubleQuotes(_sourceIndex), StringFormat.DoubleQuotes(_actionSource), StringFormat.DoubleQuotes(_actionSourceBaseURL), StringFormat.DoubleQuotes(_actionSourceItemName), StringFormat.DoubleQuotes(_actionSourceFileVersion), StringFormat.DoubleQuotes(_actionDestination), StringFormat.DoubleQuotes(_actionDestinationBaseURL), StringFormat.DoubleQuotes(_actionDestinationItemName), StringFormat.DoubleQuotes(_actionDestinationFileVersion), StringFormat.DoubleQuotes(_actionFileSize), StringFormat.DoubleQuotes(_actionResult), StringFormat.DoubleQuotes(_actionRemarks), StringFormat.DoubleQuotes(_actionStatus), StringFormat.DoubleQuotes(_actionInfo));
                         _activityLogWriter.Flush();
 
@@ -388,7 +386,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         // previous action; otherwise it stays empty.
                         if (_destinationList != null && !string.IsNullOrEmpty(_destinationList.SiteCollectionName) && _previousActionDestination != _destinationList.SiteCollectionName)
                         {
-                            destination = _previousActionDestination;
+                            destination = _destinationList.SiteCollectionName;
+                            _previousActionDestination = destination;
                         }
 
                         // Each item row leaves the overall result Incomplete and the status
@@ -399,10 +398,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         TrackListItemProcessCount();
                         TrackProcessedItems(_sourceIndex);
 
-                        // Entries are cleared whenever destination differs from the previous
-                        // destination, and that includes the case where destination stayed empty
-                        // because nothing changed.
-                        if (!String.Equals(destination, _previousActionDestination, StringComparison.InvariantCultureIgnoreCase))
+                        // Entries are cleared only when destination was set, that is when the
+                        // site collection changed since the previous action.
+                        if (!string.IsNullOrEmpty(destination))
                         {
                             _canClearEntries = true;
                         }
@@ -413,7 +411,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     else
                     {
-                        _activityLogWriter.WriteLine("{0}{1}{2}{3}{4}{5}{6}{7}{8}{9}{10}",
+                        _activityLogWriter.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}{0}{10}",
                         delimiter, StringFormat.DoubleQuotes(_actionSource), StringFormat.DoubleQuotes(_actionDestination), StringFormat.DoubleQuotes(_bulkSourcePort), StringFormat.DoubleQuotes(_bulkDestinationPort), StringFormat.DoubleQuotes(_bulkStoragePath), StringFormat.DoubleQuotes(_bulkExportLog), StringFormat.DoubleQuotes(_bulkImportLog), StringFormat.DoubleQuotes(_actionTime), StringFormat.DoubleQuotes(_actionRemarks), StringFormat.DoubleQuotes(_actionStatus));
                         _activityLogWriter.Flush();
 
@@ -504,7 +502,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
                 if (_errorActivityLogWriter != null)
                 {
-                    _errorActivityLogWriter.WriteLine("{0}{1}{2}{3}{4}{5}{6}{7}{8}{9}{10}{11}{12}{13}{14}{15}",
+                    _errorActivityLogWriter.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}{0}{7}{0}{8}{0}{9}{0}{10}{0}{11}{0}{12}{0}{13}{0}{14}{0}{15}",
                     delimiter, StringFormat.DoubleQuotes(_actionTime), StringFormat.DoubleQuotes(_sourceIndex), StringFormat.DoubleQuotes(_actionSource), StringFormat.DoubleQuotes(_actionSourceBaseURL), StringFormat.DoubleQuotes(_actionSourceItemName), StringFormat.DoubleQuotes(_actionSourceFileVersion), StringFormat.DoubleQuotes(_actionDestination), StringFormat.DoubleQuotes(_actionDestinationBaseURL), StringFormat.DoubleQuotes(_actionDestinationItemName), StringFormat.DoubleQuotes(_actionDestinationFileVersion), StringFormat.DoubleQuotes(_actionFileSize), StringFormat.DoubleQuotes(_actionResult), StringFormat.DoubleQuotes(_actionRemarks), StringFormat.DoubleQuotes(_actionStatus), StringFormat.DoubleQuotes(_actionInfo));
                     _errorActivityLogWriter.Flush();
                 }
@@ -533,7 +531,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 if (_activityWriter != null)
                 {
-                    _activityWriter.WriteLine("{0}{1}{2}{3}{4}{5}",
+                    _activityWriter.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}",
                     delimiter, StringFormat.DoubleQuotes(_actionSource), StringFormat.DoubleQuotes(_actionDestination), StringFormat.DoubleQuotes(_actionStatusIndex), StringFormat.DoubleQuotes(_sourceIndex), StringFormat.DoubleQuotes(_actionSourceFileVersion));
                     _activityWriter.Flush();
                 }
