@@ -167,12 +167,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
             public bool MinorVersioningEnabled;
             public bool ModerationEnabled;
             /// <summary>
-            /// This returns true when any one of the three settings matches, not only when all
-            /// three match. For example, versioning on/off against on/on compares as true through
-            /// the moderation flag.
+            /// This returns true only when all three settings match. For example, versioning
+            /// on/off against on/on compares as false even though the moderation flag matches.
             /// </summary>
             public bool Compare(SPListSettings target) {
-                return (this.VersioningEnabled == target.VersioningEnabled || this.MinorVersioningEnabled == target.MinorVersioningEnabled || this.ModerationEnabled == target.ModerationEnabled);
+                return (this.VersioningEnabled == target.VersioningEnabled && this.MinorVersioningEnabled == target.MinorVersioningEnabled && this.ModerationEnabled == target.ModerationEnabled);
             }
         }
         public partial class ItemExportHandler : IListItemExport {
