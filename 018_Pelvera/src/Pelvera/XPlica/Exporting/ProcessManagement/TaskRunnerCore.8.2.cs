@@ -390,7 +390,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     spItemTempLocation = cutFileName(spItemTempLocation);
                     if (AutoGetAttributeFlag.ExportAttributeOptions == 1)
                     {
-                        AutoAddMetadata(spItemTemp, spDocLibItem);
+                        AutoAddMetadata(spItemTemp ?? ((SharePointVersionItem)spItem).ParentSharePointItem, spDocLibItem);
                     }
                     else
                     {
