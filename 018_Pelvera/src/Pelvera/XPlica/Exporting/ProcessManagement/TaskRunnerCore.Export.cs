@@ -365,9 +365,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 foreach (var child in cp.Properties.ChildElements)
                                 {
-                                    // Properties are matched on their "val" attribute, ignoring
+                                    // Properties are matched on their "name" attribute, ignoring
                                     // case.
-                                    if (string.Equals(child.GetAttribute("val", "").Value, XPlicaActions.PROPERTY_ORIGNALFILENAME,
+                                    if (string.Equals(child.GetAttribute("name", "").Value, XPlicaActions.PROPERTY_ORIGNALFILENAME,
                                         StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         cp.Properties.RemoveChild(child);
@@ -394,7 +394,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 foreach (var child in cp.Properties.ChildElements)
                                 {
-                                    if (string.Equals(child.GetAttribute("val", "").Value, XPlicaActions.PROPERTY_ORIGNALFILENAME,
+                                    if (string.Equals(child.GetAttribute("name", "").Value, XPlicaActions.PROPERTY_ORIGNALFILENAME,
                                         StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         cp.Properties.RemoveChild(child);
@@ -419,7 +419,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 foreach (var child in cp.Properties.ChildElements)
                                 {
-                                    if (string.Equals(child.GetAttribute("val", "").Value, XPlicaActions.PROPERTY_ORIGNALFILENAME,
+                                    if (string.Equals(child.GetAttribute("name", "").Value, XPlicaActions.PROPERTY_ORIGNALFILENAME,
                                         StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         cp.Properties.RemoveChild(child);
