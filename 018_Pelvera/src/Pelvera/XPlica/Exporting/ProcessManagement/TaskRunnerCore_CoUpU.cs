@@ -413,9 +413,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					if (_destinationContentType != null)
 					{
 						_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
-						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldValue);
+						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
 						_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
-						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldValue);
+						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
 					}
 					if (_destinationContentType == null)
 					{
