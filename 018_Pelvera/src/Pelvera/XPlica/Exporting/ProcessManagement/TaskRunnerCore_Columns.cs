@@ -158,8 +158,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 				try
 				{
 					descriptionIndex = value.LastIndexOf("|description:", StringComparison.InvariantCultureIgnoreCase);
-					text = value.Substring(descriptionIndex + 7);
-					url = value.Substring(7, descriptionIndex - 7);
+					text = value.Substring(descriptionIndex + 13);
+					url = value.Substring(4, descriptionIndex - 4);
 					isUrl = true;
 				}
 				catch (Exception writeEx)
@@ -194,8 +194,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 		/// <summary>
 		/// Returns an empty string on success and a user-facing message otherwise; it never throws.
 		/// Empty or whitespace-only values return empty with no details and no key. Results are
-		/// cached in Lookups under the raw column value, so a repeated value skips the web service
-		/// call.
+		/// cached in Lookups under the column name and raw column value, so a repeated value in the
+		/// same column skips the web service call.
 		/// </summary>
 		internal string ConstructLobColumnValue(SPListItemColumnValuePairBase groupColumn, string columnValue, out string compiledKey, out LobSystemDetails details)
 		{
@@ -213,9 +213,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					// otherwise the column is reported as not settable.
 					if (xlistWebService != null && xlistWebService.CanUpdateSystemMetadata)
 					{
-						if (Lookups != null && Lookups.ContainsKey(columnValue))
+						string lookupKey = string.Concat(groupColumn.SpFieldDisplayName, "|", columnValue);
+						if (Lookups != null && Lookups.ContainsKey(lookupKey))
 						{
-							objLookup = Lookups[columnValue];
+							objLookup = Lookups[lookupKey];
 							compiledKey = objLookup.CompiledValue;
 							details = objLookup.Details;
 							LogHelper.log.WriteToLog(Resource.TaskRunnerCoreColumns, Resource.BDCValueFound, Resource.ValueFrom, columnValue);
@@ -248,9 +249,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 								}
 								// The ContainsKey check keeps a duplicate value from throwing on
 								// Add.
-								if (Lookups != null && !Lookups.ContainsKey(columnValue))
+								if (Lookups != null && !Lookups.ContainsKey(lookupKey))
 								{
-									Lookups.Add(columnValue, new TaskRunnerCore.CompiledLookup(compiledKey, details));
+									Lookups.Add(lookupKey, new TaskRunnerCore.CompiledLookup(compiledKey, details));
 								}
 							}
 							else
