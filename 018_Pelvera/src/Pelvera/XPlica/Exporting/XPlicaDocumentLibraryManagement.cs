@@ -65,6 +65,13 @@ namespace Pelvera.XPlica.Exporting
 								{
 									isUpdated = this.UpdateListItem(spImportListItem, out _itemVersion, out _itemSize);
 
+									// A failed save keeps the status and error text that
+									// UpdateListItem set; the finally blocks still run.
+									if (!isUpdated)
+									{
+										return;
+									}
+
 									// Clears any text a failed earlier step left, so warnings
 									// gathered later start from an empty string.
 									_exceptionInformation = "";
