@@ -40,22 +40,17 @@ namespace Pelvera.XPlica.Exporting
                 if (result < 0 || result == 0)
                 {
 
-                    double exportedSPVersion = 0;
+                    System.Version exportedSPVersion = null;
 
                     if (!string.IsNullOrEmpty(_sPVersion))
                     {
-                        // Both version strings are parsed as doubles with the current culture, so
-                        // "2.10" compares as 2.1 and is treated as less than "2.9"; the
-                        // System.Version comparisons below do not have that behaviour.
-                        exportedSPVersion = Convert.ToDouble(_sPVersion);
+                        // The stored version string is parsed as a System.Version, so its parts
+                        // compare numerically and "2.10" is greater than "2.9".
+                        System.Version.TryParse(_sPVersion, out exportedSPVersion);
                     }
-                    string SP_VersionN = versionNumber.ToString();
-                    // A version with more than two parts, such as 1.2.3, cannot be parsed as a
-                    // double and throws here, before the switch is reached.
-                    double currentFileVersion = Convert.ToDouble(SP_VersionN);
 
 
-                    if (exportedSPVersion > currentFileVersion)
+                    if (exportedSPVersion != null && exportedSPVersion > versionNumber)
                     {
                         return false;
                     }
@@ -923,6 +918,7 @@ namespace Pelvera.XPlica.Exporting
                             #region MULTI VALUED
                             String metaFieldValue = String.Empty;
                             int taxonomyWssIdInt = -1;
+                            bool hasPendingWssId = false;
 
                             try
                             {
@@ -973,6 +969,7 @@ namespace Pelvera.XPlica.Exporting
                                                 if (!int.TryParse(termDetails.TermWssID, out taxonomyWssIdInt))
                                                 {
                                                     taxonomyWssIdInt = -1;
+                                                    hasPendingWssId = true;
                                                 }
                                                 fieldValue += termDetails.TermLabel + Constants.TERMLABEL_TERMGUID_COMB_SEPARATOR + termDetails.TermGUID + Resources.XPLICA_INFO_LIST_VALUE_SEPARATOR;
                                                 // Each term adds id, header, label, separator, GUID
@@ -998,10 +995,9 @@ namespace Pelvera.XPlica.Exporting
                                             {
                                                 string fieldValue1 = taxonomyWssIdValue;
                                                 string fieldValue2 = fieldValue;
-                                                // taxonomyWssIdInt holds only the last resolved
-                                                // term's id here, so the field is queued only when
-                                                // that last term had no numeric id.
-                                                if (taxonomyWssIdInt == -1 && !_taxonomyPendingFixes.Contains(spField))
+                                                // The field is queued when any resolved term had
+                                                // no numeric id.
+                                                if ((taxonomyWssIdInt == -1 || hasPendingWssId) && !_taxonomyPendingFixes.Contains(spField))
                                                 {
                                                     _taxonomyPendingFixes.Add(spField);
                                                 }
