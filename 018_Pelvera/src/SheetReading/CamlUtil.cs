@@ -206,6 +206,7 @@ namespace SheetReading
                         string.Equals(DisplayFormat, Strings.RemovableFormatPrefixAlt(), StringComparison.InvariantCultureIgnoreCase))
                     {
                         ReadDateTimeFormat = ReadDateTimeFormat.Replace(DisplayFormat, "").Trim();
+                        idxFormat = ReadDateTimeFormat.IndexOf(Strings.FormatValueSeparator());
                     }
 
                     int formatLength = ReadDateTimeFormat.Length - idxFormat;
