@@ -23,8 +23,8 @@ namespace SheetReading {
 
 			string sheetName = fieldContent.SheetName;
 			try {
-				// This extension check ignores case. The checks in ReadPage and CountRows are
-				// exact and case-sensitive.
+				// This extension check ignores case. The checks in ReadPage and CountRows also
+				// ignore case.
 				if(!fieldContent.FileName.EndsWith(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 					if(fieldContent.ContentTable == null) {
 						fieldContent.ContentTable = new System.Data.DataTable();
@@ -73,7 +73,7 @@ namespace SheetReading {
 			if(!System.IO.File.Exists(fieldContent.FileName)) {
 				strMessage = string.Format(App.Migration.Strings.bii(), fieldContent.FileName);
 				isError = true;
-			} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz())) {
+			} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 				try {
 					// The first workbook page asks for one extra row, and positions are one-based.
 					// startIndex 0 with count 10 reads 11 rows from position 1. startIndex 20 with
@@ -115,7 +115,7 @@ namespace SheetReading {
 				if(!System.IO.File.Exists(fieldContent.FileName)) {
 					strMessage = string.Format(App.Migration.Strings.bii(), fieldContent.FileName);
 					isError = true;
-				} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz())) {
+				} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 					try {
 						fieldContent.ContentTable = fieldContent.OpenXMLReader.__na6ef1e51e6f1236497c60285(1);
 					} catch(System.Exception exp) {
@@ -135,7 +135,7 @@ namespace SheetReading {
 			// Every call, page 0 included, clears the rows and replaces the table with the page at
 			// startIndex + 1. ContentTable must be non-null, and the instance reader for the file
 			// type must be set.
-			if(fieldContent.FileName.EndsWith(App.Migration.Strings.bzz())) {
+			if(fieldContent.FileName.EndsWith(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 				fieldContent.ContentTable.Rows.Clear();
 				fieldContent.ContentTable = fieldContent.OpenXMLReader.__na6ef1e51e6f1236497c60285(startIndex + 1);
 			} else {
@@ -160,7 +160,7 @@ namespace SheetReading {
 			if(!System.IO.File.Exists(fieldContent.FileName)) {
 				strMessage = string.Format(App.Migration.Strings.bii(), fieldContent.FileName);
 				isError = true;
-			} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz())) {
+			} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 				try {
                     count = Pa3cjZ.WorkbookReader.__nca44371d43233502944d7ab6(fieldContent.FileName, fieldContent.SheetName, ref strMessage);
 				} catch(System.Exception exp) {
