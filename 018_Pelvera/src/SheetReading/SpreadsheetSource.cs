@@ -84,12 +84,11 @@ namespace SheetReading {
 		/// </summary>
 		/// <returns>True if it is populated successfully otherwise false</returns>
 		public bool Read() {
-			// Read returns true whenever LoadContentTable does not throw.
+			// Read returns the result that LoadContentTable reports.
 			if(isLoaded) {
 				return true;
 			}
-			SheetReader.LoadContentTable(this);
-			return true;
+			return SheetReader.LoadContentTable(this);
 		}
 
 		/// <summary>
