@@ -98,6 +98,7 @@ namespace SheetReading {
 				// exist, the table is left as it was.
 				table = dataSet.Tables[0];
 				table.Columns[App.Migration.Strings.ªњ()].AutoIncrement = false;
+				isLoaded = true;
 			}
 			return true;
 		}
