@@ -196,9 +196,9 @@ namespace a {
                         }
                         handler = folderHandler;
                         handler.Prepare(vj, drDtpZ, vh);
-                        // The exporter is built around vl, not around the handler prepared just
-                        // above.
-                        result = new ListItemExportTask.FallbackItemExporter(vl, vj);
+                        // The exporter is built around vl together with the folder handler
+                        // prepared just above.
+                        result = new ListItemExportTask.FallbackItemExporter(vl, handler, vj);
                     } else {
                         handler = new ListItemExportTask.iXBUKZ();
                         handler.Prepare(vj, drDtpZ, vh);
