@@ -465,10 +465,10 @@ namespace a
                         {
                             Area targetSubArea = nt(subArea, targetArea);
 
-                            // The recursion passes targetArea, not targetSubArea, so nested
-                            // subareas are copied under the same target area.
+                            // The recursion passes targetSubArea, so nested subareas are copied
+                            // under their own target area.
                             if (targetSubArea != null)
-                                ProcessArea(subArea, targetArea, ref text1, ref text2, ref text3, ref text4);
+                                ProcessArea(subArea, targetSubArea, ref text1, ref text2, ref text3, ref text4);
                             else
                             {
                                 XPmaEZ = subArea.AreaUrl;
@@ -510,6 +510,7 @@ namespace a
             bool limitReached = false;
 
             int versionCount = 1;
+            bool eligible = false;
 
             kk = string.Empty;
 
@@ -529,6 +530,7 @@ namespace a
                             // reports a skip must clear it, or the finally block adds a "nothing
                             // exported" row.
                             nothingExported = true;
+                            eligible = true;
                             string fileName = sourceFile.Name;
                             // These counters are raised once per file, not per version. fk counts
                             // versions separately.
@@ -777,6 +779,7 @@ namespace a
                         // message was already set.
                         report = true;
                         fn++;
+                        eligible = true;
 
                         if (!string.IsNullOrEmpty(jh))
                         {
@@ -824,7 +827,7 @@ namespace a
                 // Statistics and the transfer record are written only when something was copied or
                 // skipped. The czm check above only controls whether the "nothing exported"
                 // message is shown.
-                if (!nothingExported)
+                if (eligible && !nothingExported)
                 {
                     tu(sourceFile.AbsoluteUrl, ey, eb, sourceFile.Version.ToString());
 
@@ -859,6 +862,8 @@ namespace a
 
             int versionCount = 1;
 
+            bool eligible = false;
+
             // CSOM is used only when the job asks for it and czl is not set.
             targetFolder.RequestManager.UseCsomApi = !czl && jm.ItemOptions.UseCsomApi;
 
@@ -873,6 +878,7 @@ namespace a
                         try
                         {
                             nothingExported = true;
+                            eligible = true;
                             string itemName = sourceItem.Name;
                             VQ4KzZ++;
 
@@ -1078,6 +1084,7 @@ namespace a
                     {
                         report = true;
                         fn++;
+                        eligible = true;
 
                         if (!string.IsNullOrEmpty(jh))
                         {
@@ -1119,7 +1126,7 @@ namespace a
                         ew = bo.cgu();
                 }
 
-                if (!nothingExported)
+                if (eligible && !nothingExported)
                 {
                     tu(sourceItem.AbsoluteUrl, ey, eb, sourceItem.Version.ToString());
 
