@@ -196,10 +196,10 @@ namespace ActivityViews
             }
 
             double SNo = 0;
-            if(mappingDataTable.Rows.Count >= 0)
+            if(mappingDataTable.Rows.Count > 0)
             {
-                // The new row takes row count + 1, so with three rows it gets SNo 4.
-                SNo = mappingDataTable.Rows.Count + 1;
+                // The new row takes the largest SNo + 1, so with a largest SNo of 6 it gets SNo 7.
+                SNo = Convert.ToDouble(mappingDataTable.Compute("MAX(SNo)", "")) + 1;
             }
             else
             {
