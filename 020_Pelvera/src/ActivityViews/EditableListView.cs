@@ -128,7 +128,17 @@ namespace ActivityViews
         //public application interfaces
         public void ClearEditorValue(int row, int subItem)
         {
-            editors[new CellKey(row, subItem)] = null;
+            bool found = false;
+            foreach (CellKey candidate in new ArrayList(editors.Keys))
+            {
+                if (candidate.Row == row && candidate.Column == subItem)
+                {
+                    editors[candidate] = null;
+                    found = true;
+                }
+            }
+            if (!found)
+                editors[new CellKey(row, subItem)] = null;
         }
 
         /// <summary>
@@ -448,7 +458,7 @@ namespace ActivityViews
                 {
                     this.Items[editRow].SubItems[editColumn].Text = editCombo.Text;
                     // Hides the combo after a pick unless KeepComboVisible is set.
-                    editCombo.Visible = !keepComboVisible;
+                    editCombo.Visible = keepComboVisible;
 
                 }
             }
