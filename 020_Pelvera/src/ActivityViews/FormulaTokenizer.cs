@@ -37,8 +37,13 @@ namespace ActivityViews
 
                 if (ch == '"')
                 {
-                    quotes = !quotes;
                     formulatokens.Add(new FormulaToken(ch.ToString(), cno, RTBCharacterType.Attribute));
+                    if (!quotes)
+                    {
+                        quotes = true;
+                        characters.Clear();
+                        continue;
+                    }
                 }
                 if (!quotes)
                 {
@@ -65,7 +70,7 @@ namespace ActivityViews
 
                             // Only listed names get Element. Other names before '(' keep Kind at
                             // its default value.
-                            if (functionlist.Contains(token.Text.ToUpperInvariant()))
+                            if (functionlist.Contains(token.Text.Trim().ToUpperInvariant()))
                             {
                                 token.Kind = RTBCharacterType.Element;
                             }
@@ -73,6 +78,7 @@ namespace ActivityViews
                             formulatokens.Add(token);
 
                         }
+                        characters.Clear();
                         // Commas, operators and other punctuation outside quotes produce no token.
                         if (!char.IsWhiteSpace(ch))
                         {
