@@ -156,7 +156,7 @@ namespace ActivityViews
             {
                 this.itemsComboBox.Items.Add(new ScrollingPanel.ComboItem
                 {
-                    Selectable = false,
+                    Selectable = !item.StartsWith("--"),
                     Text = item,
                     Value = index
                 });
