@@ -222,6 +222,9 @@ namespace DocumentTools
                 string delimiter = Pelvera.Windows.Application.Usage.Product.JetTextDelimiter;
                 if (delimiter == string.Empty)
                     delimiter = ",";
+                DataRow[] rows = this.m_ParsedDataTable.Select(string.Empty, "SNo");
+                if (rows.Length > 0 && !this.m_ParsedDataTable.Columns.Contains("Source Path"))
+                    throw new InvalidOperationException("No column with name 'Source Path' found in the batch table.");
                 // FileMode.Create replaces the whole file. The writer uses UTF-16 with a byte
                 // order mark, which DetectFileEncoding reads back as Unicode.
                 using (System.IO.FileStream fs = new FileStream(m_FilePath, FileMode.Create))
@@ -229,11 +232,10 @@ namespace DocumentTools
                     using (System.IO.StreamWriter sw = new StreamWriter(fs, Encoding.Unicode))
                     {
                         sw.WriteLine(string.Format("\"{0}\"{1}\"{2}\"", "Source Path", delimiter, "Destination Path"));
-                        foreach (DataRow DestinationPathColumnValue in this.m_ParsedDataTable.Select(string.Empty, "SNo"))
+                        foreach (DataRow DestinationPathColumnValue in rows)
                         {
                             // Needs a "Source Path" column, which the constructor does not add.
-                            // Without it the indexer throws, the error is logged, and the file is
-                            // left truncated.
+                            // Its presence is checked before the file is replaced.
                             sw.WriteLine(string.Format("\"{0}\"{1}\"{2}\"", DestinationPathColumnValue["Source Path"].ToString(),
                                 delimiter, DestinationPathColumnValue["Destination Path"].ToString()));
                         }
@@ -243,7 +245,7 @@ namespace DocumentTools
                     fs.Close();
                 }
             }
-            catch (Exception e) { Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("UpdateItemsDataFile", "Save", e.Message); }
+            catch (Exception e) { Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("UpdateItemsDataFile", "Save", e.Message); throw; }
         }
 
         public void SaveBatchFile()
@@ -277,7 +279,7 @@ namespace DocumentTools
                     fs.Close();
                 }
             }
-            catch (Exception e) { Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("UpdateItemsDataFile", "Save", e.Message); }
+            catch (Exception e) { Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("UpdateItemsDataFile", "Save", e.Message); throw; }
         }
 
         /// <summary>
