@@ -23,7 +23,8 @@ namespace DocumentTools
             if (!File.Exists(source.FileName))
             {
                 error = string.Format("Unable to locate / access {0}", source.FileName);
-                return false;
+                source.ContentTable = null;
+                throw new Exception(error);
             }
 
             // .xlsx files skip OleDb; the helper reports trouble through the error string, not by
