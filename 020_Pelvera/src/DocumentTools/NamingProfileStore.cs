@@ -77,7 +77,10 @@ namespace DocumentTools
 
             foreach (DataRow row in profileTable.Rows)
             {
-                profileList.Add(row["Name"].ToString());
+                if (row.RowState != DataRowState.Deleted)
+                {
+                    profileList.Add(row["Name"].ToString());
+                }
             }
 
             return profileList.AsReadOnly();
@@ -96,7 +99,7 @@ namespace DocumentTools
 
             if (profile == null)
             {
-                // Callers that loop over the result must check for null; RemoveMappings does not.
+                // Callers that loop over the result must check for null.
                 return null;
             }
 
@@ -192,6 +195,11 @@ namespace DocumentTools
         public void RemoveMappings(string profileName)
         {
             DataRow[] rules = GetProfileMappings(profileName);
+            if (rules == null)
+            {
+                return;
+            }
+
             foreach (DataRow rule in rules)
             {
                 rule.Delete();
