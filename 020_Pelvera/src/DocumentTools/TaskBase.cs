@@ -104,7 +104,7 @@ namespace DocumentTools
                 string createdon;
 				try
 				{
-					createdon = Directory.GetCreationTime(GetDetailsPath(_tn)).ToString();
+					createdon = Directory.GetCreationTime(GetDetailsPath(_tn, RootFolder)).ToString();
 				}
 				catch(Exception exp)
 				{
@@ -472,6 +472,7 @@ namespace DocumentTools
 				catch(Exception exp)
 				{
 					ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskBase","Save",exp.Message);
+					return false;
 				}
 				finally
 				{
@@ -486,8 +487,9 @@ namespace DocumentTools
 			catch(Exception exp)
 			{
 				ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskBase","Save",exp.Message);
+				return false;
 			}			
-			// Errors are only logged; callers always get true.
+			// Errors are logged and reported to callers as false.
 			return true;
 		}
 		protected void LoadFromTaskInfo()
@@ -504,9 +506,8 @@ namespace DocumentTools
                 {
                     _tt = TaskInfo["TaskType"].ToString();
                     _stn = TaskInfo["SourceTaskName"].ToString();
-                    // A Details.XML lacking this attribute yields DBNull, whose text is empty, so
-                    // bool.Parse throws FormatException here.
-                    _crtrf = bool.Parse(TaskInfo["CreatedThroughReimportFeature"].ToString());                    
+                    // A Details.XML lacking this attribute yields DBNull, which is read as false.
+                    _crtrf = TaskInfo.IsNull("CreatedThroughReimportFeature") ? false : bool.Parse(TaskInfo["CreatedThroughReimportFeature"].ToString());                    
                 }
 			}
 		}
@@ -550,8 +551,7 @@ namespace DocumentTools
 		//static methods
 		public static string GetDetailsPath(string tskname)
 		{
-			// Always looks under AppStorage.abn, never under a task's RootFolder. CreatedOn and
-			// LastModified use this overload.
+			// Always looks under AppStorage.abn, never under a task's RootFolder.
 			return Path.Combine(AppStorage.abn,tskname)+"\\Details.XML";
 		}
         public static string GetDetailsPath(string tskname, string atblocation)
