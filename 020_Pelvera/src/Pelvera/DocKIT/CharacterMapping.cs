@@ -189,6 +189,7 @@ namespace Pelvera.DocKIT
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("CharacterMapping",
                                    "Save", ex.Message);
+                throw;
             }
             finally
             {
