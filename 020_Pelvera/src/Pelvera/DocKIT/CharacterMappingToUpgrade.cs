@@ -59,7 +59,10 @@ namespace Pelvera.DocKIT
             List<string> availProfiles = new List<string>();
             foreach (DataRow row in m_ProfilesTable.Rows)
             {
-                availProfiles.Add(row["Name"].ToString());
+                if (row.RowState != DataRowState.Deleted)
+                {
+                    availProfiles.Add(row["Name"].ToString());
+                }
             }
             return availProfiles.AsReadOnly();
 
