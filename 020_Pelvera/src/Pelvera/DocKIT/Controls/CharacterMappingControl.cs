@@ -230,11 +230,11 @@ namespace Pelvera.DocKIT.Controls
 			}
 
 			double dataindex = 0;
-			if (m_MappingTable.Rows.Count >= 0)
+			if (m_MappingTable.Rows.Count > 0)
 			{
-				// The new row goes after rows numbered up to the count. Three rows numbered 1, 2,
+				// The new row goes after the highest SNo. Three rows numbered 1, 2,
 				// 3 give the new row 4.
-				dataindex = m_MappingTable.Rows.Count + 1;
+				dataindex = Convert.ToDouble(m_MappingTable.Compute("Max(SNo)", "")) + 1;
 			}
 			else
 			{
@@ -790,6 +790,7 @@ namespace Pelvera.DocKIT.Controls
             this.ReplaceTextBox.Name = "ReplaceTextBox";
             this.ReplaceTextBox.Size = new System.Drawing.Size(88, 20);
             this.ReplaceTextBox.TabIndex = 12;
+            this.ReplaceTextBox.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.ReplaceTextBox_KeyPress);
             // 
             // NavigationPanel
             // 
