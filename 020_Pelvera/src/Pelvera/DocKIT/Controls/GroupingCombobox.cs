@@ -94,9 +94,9 @@ namespace Pelvera.DocKIT.Controls
                 {
                     // Value is the item's position at load time, so Value + 1 is the entry right
                     // after the heading. This holds only while Items has not changed since
-                    // LoadItems. If the heading is the last entry, the index equals Items.Count
-                    // and the set throws.
-                    myCombo.SelectedIndex = (myCombo.SelectedItem as ComboBoxItem).Value + 1;
+                    // LoadItems. If the heading is the last entry, the selection is cleared instead.
+                    int nextIndex = (myCombo.SelectedItem as ComboBoxItem).Value + 1;
+                    myCombo.SelectedIndex = nextIndex < myCombo.Items.Count ? nextIndex : -1;
                 }
             });
         }
