@@ -259,9 +259,8 @@ namespace Pelvera.DocKIT.Controls
         /// <param name="type">Column Type.</param>
         public void RemoveMapping(string existingColumn, string type)
         {
-            // Find is given two values while the key has one column, so this call throws for a key
-            // of that size instead of returning null.
-            DataRow foundRow = m_MappingTable.Rows.Find(new object[] { existingColumn, type });
+            // Destination alone is the key, so the row is found by the existing column only.
+            DataRow foundRow = m_MappingTable.Rows.Find(existingColumn);
 
             if (foundRow != null)
             {
