@@ -51,11 +51,12 @@ namespace Pelvera.DocKIT.Controls
 
             // The Font is detached from the control before it is disposed, so the page no longer
             // refers to a disposed font.
-            System.Drawing.Font fnt = this.Font;
+            System.Drawing.Font fnt = disposing ? this.Font : null;
             if(fnt != null)
             {
                 this.Font = null;
-                fnt.Dispose();
+                if (!object.ReferenceEquals(fnt, this.Font))
+                    fnt.Dispose();
                 fnt = null;
             }
 
