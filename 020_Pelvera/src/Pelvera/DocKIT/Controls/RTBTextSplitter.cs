@@ -30,10 +30,12 @@ namespace Pelvera.DocKIT.Controls
 				// raw string.
 				if(currentCharacter == 0xFEFF)
 					continue;
-				if(currentCharacter == '\"')
+				if(currentCharacter == '\"' && !isDoubleQuoteFound)
 				{
-					isDoubleQuoteFound = !isDoubleQuoteFound;
+					isDoubleQuoteFound = true;
+					m_CharacterList.Clear();
 					RTBTextCollection.Add(new RTBText(currentCharacter.ToString(), stringLength, RTBCharacterType.Attribute));
+					continue;
 					
 				}
 				if(!isDoubleQuoteFound)
@@ -64,6 +66,8 @@ namespace Pelvera.DocKIT.Controls
 								textObj.Type = RTBCharacterType.Element;
 							RTBTextCollection.Add(textObj);
 						}
+						else
+							m_CharacterList.Clear();
 						// Only '(' and ')' get tokens. Other punctuation and whitespace produce
 						// none.
 						if(!char.IsWhiteSpace(currentCharacter))
@@ -92,6 +96,7 @@ namespace Pelvera.DocKIT.Controls
 						textObj.Text = new string(m_CharacterList.ToArray());
 						RTBTextCollection.Add(textObj);
 						m_CharacterList.Clear();
+						RTBTextCollection.Add(new RTBText(currentCharacter.ToString(), stringLength, RTBCharacterType.Attribute));
 					}
 					else if(currentCharacter != '\"')
 					{
