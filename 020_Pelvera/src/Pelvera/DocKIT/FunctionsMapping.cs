@@ -74,10 +74,10 @@ namespace Pelvera.DocKIT
 				ErrorLog.ActiveErrorLogWriter.WriteToLog("CharacterMapping", "Save", ex.Message);
 			}
 
-			// Only ConfigFolderPath itself is created here.
-			if(!Directory.Exists(TaskManager.ConfigFolderPath))
+			// The template subfolder is created here, along with any missing parent folders.
+			if(!Directory.Exists(TaskManager.ConfigFolderPath + "\\ColumnMappingTemplates\\" + templateName))
 			{
-				Directory.CreateDirectory(TaskManager.ConfigFolderPath);
+				Directory.CreateDirectory(TaskManager.ConfigFolderPath + "\\ColumnMappingTemplates\\" + templateName);
 			}
 					
 			XmlTextWriter xmlwriter = null;
