@@ -59,18 +59,26 @@ namespace Pelvera.DocKIT
                 LoadRow();
                 m_FieldName = "CreatedThroughReimportFeature";
 
-                // Missing row or empty cell reads as false. Only a non-null cell overwrites the
-                // backing field, so the getter can replace a value set earlier through the setter.
+                // Missing row or empty cell reads as the backing field. Only a non-null cell overwrites the
+                // backing field, and the setter keeps that cell in step with the value it sets.
                 if (m_DetailsRow == null || System.DBNull.Value.Equals(m_DetailsRow[m_FieldName]))
                 {
-                    return false;
+                    return _createdThroughReimportFeature;
                 }
 
                 _createdThroughReimportFeature = Convert.ToBoolean(m_DetailsRow[m_FieldName]);
 
                 return _createdThroughReimportFeature;
             }
-            set { _createdThroughReimportFeature = value; }
+            set
+            {
+                _createdThroughReimportFeature = value;
+                LoadRow();
+                if (m_DetailsRow != null)
+                {
+                    m_DetailsRow["CreatedThroughReimportFeature"] = value;
+                }
+            }
         }
         [XmlAttribute]
         public string SourceTaskName
@@ -329,6 +337,7 @@ namespace Pelvera.DocKIT
                 catch (Exception ex)
                 {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskBase", "Save", ex.Message);
+                    return false;
                 }
                 finally
                 {
@@ -345,9 +354,9 @@ namespace Pelvera.DocKIT
             catch (Exception ex)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskBase", "Save", ex.Message);
+                return false;
             }
-            // Always returns true. Failures are only logged, so callers cannot detect a failed
-            // save from this value.
+            // Returns false when a failure was logged, true otherwise.
             return true;
         }
 
