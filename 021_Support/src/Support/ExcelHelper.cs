@@ -29,7 +29,7 @@ namespace Support
             System.Text.Encoding mEncoding = System.Text.Encoding.ASCII;
             try
             {
-                using (System.IO.FileStream myStream = new System.IO.FileStream(path, System.IO.FileMode.Open))
+                using (System.IO.FileStream myStream = new System.IO.FileStream(path, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite))
                 {
                     using (System.IO.StreamReader myReader = new System.IO.StreamReader(myStream, true))
                     {
