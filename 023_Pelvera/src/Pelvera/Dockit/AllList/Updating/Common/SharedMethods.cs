@@ -166,9 +166,9 @@ namespace Pelvera.DocKIT.AllList.Updating.Common
 
             try
             {
-                // Convert.ToInt64 rejects fractional text such as "1.5". That throws, gets logged,
-                // and the method returns an empty string.
-                double fileSize = Convert.ToInt64(kilobyteValue);
+                // Text that is not a number throws, gets logged, and the method returns an empty
+                // string.
+                double fileSize = Convert.ToDouble(kilobyteValue);
 
                 // Zero or negative sizes give an empty string instead of a byte count. For
                 // example, "2" gives "2048" and "0" gives "".
@@ -247,7 +247,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Common
                 // in.
                 foreach (MetadataFieldInformation fieldInfo in fieldInformation)
                 {
-                    if (string.Equals(fieldInfo.FieldName, mappedFieldType,
+                    if (string.Equals(fieldInfo.FieldName, fieldName,
                         StringComparison.InvariantCultureIgnoreCase))
                     {
                         fieldTitle = fieldInfo.FieldName;
@@ -255,7 +255,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Common
                         break;
                     }
 
-                    if (string.Equals(fieldInfo.FieldStaticName, mappedFieldType,
+                    if (string.Equals(fieldInfo.FieldStaticName, fieldName,
                             StringComparison.InvariantCultureIgnoreCase))
                     {
                         fieldTitle = fieldInfo.FieldName;
@@ -293,6 +293,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Common
                     if (string.Equals(method, Labels.KeyAppend, StringComparison.InvariantCultureIgnoreCase) || string.Equals(method, Labels.KeyRemove, StringComparison.InvariantCultureIgnoreCase))
                     {
                         valueToUpdate = valueToUpdate.Replace(method, "").Trim();
+                        startIndexOfFormat = valueToUpdate.IndexOf(Labels.OpenFormatString);
                     }
 
                     int lengthOfFieldValue = valueToUpdate.Length - startIndexOfFormat;
