@@ -100,6 +100,15 @@ namespace Pelvera.DocKIT.AllList.Updating
             catch (Exception ex2)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(LogCategories.DocKITLibUpdate, LogMessageTypes.Error, "Resolving user resolution error", ex2.Message);
+                // Tokens not yet resolved or recorded are kept as unresolved so later stages or
+                // the caller still see them.
+                foreach (String remainingToken in initialValueSplit)
+                {
+                    if (remainingToken.Trim() != StringFunctions.EmptyString && !processedValueList.Contains(remainingToken))
+                    {
+                        processedValueList.Add(remainingToken);
+                    }
+                }
             }
             finally
             {
