@@ -131,10 +131,9 @@ namespace Pelvera.DocKIT.AllList.Updating.DocKITListManagement12
                 // user update.
                 if (userCreated != LocalizedStrings.UpdateNone || userModified != LocalizedStrings.UpdateNone)
                 {
-                    // This assigns rather than ORs, so it replaces any approval or date flags set
-                    // above with PersistSystemUsers alone. The other builders in this file OR in
-                    // UpdateSystemUsers instead.
-                    spMetadataUpdateDetails.UpdateType = SPMetadataUpdateType.PersistSystemUsers;
+                    // This ORs in PersistSystemUsers, keeping any approval or date flags set
+                    // above. The other builders in this file OR in UpdateSystemUsers.
+                    spMetadataUpdateDetails.UpdateType |= SPMetadataUpdateType.PersistSystemUsers;
                     // When only ModifiedBy is enabled, or neither is, the else branch selects
                     // UpdateLastModifiedBy. Both user values are passed regardless of which flags
                     // are set.
