@@ -324,7 +324,7 @@ namespace Pelvera.DocKIT.AllList.Updating {
                             // The format is uppercased first, so m, mm and mmm become the month
                             // specifiers M, MM and MMM. Left lowercase they would format minutes.
                             if ((string.Equals(valueToApply, BlockValue.m.ToString(), StringComparison.InvariantCultureIgnoreCase) | (string.Equals(valueToApply, BlockValue.mm.ToString(), StringComparison.InvariantCultureIgnoreCase) | string.Equals(valueToApply, BlockValue.mmm.ToString(), StringComparison.InvariantCultureIgnoreCase)))) {
-                                propertyvalue = valueDate.ToString(valueToApply);
+                                propertyvalue = valueDate.ToString(valueToApply.Length == 1 ? "%" + valueToApply : valueToApply);
                             } else {
                                 errorOccured = true;
                                 propertyvalue = "";
