@@ -160,6 +160,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Engine
                                         term = field.GetListSchema().GetTermCache().FindTerm(field.GetTermStoreId(), entry, new Guid(field.GetTermSetId()));
                                         if (term == null && termStore != null && termStore.IsAvailable)
                                         {
+                                            termLabel = entry.Substring(entry.LastIndexOf(StringTable.PathSeparator()) + 1).Trim();
                                             TermDetails[] terms = termStore.GetTerms(field.GetList().GetSiteUrl(), field.GetTermStoreId(), termLabel, termLimit);
                                             TermDetails match = null;
                                             if (terms != null && terms.Length > 0)
@@ -725,14 +726,14 @@ namespace Pelvera.DocKIT.AllList.Updating.Engine
         /// <summary>
         /// Same as the update rules, except that every rule's text is appended, even an empty one.
         /// Both methods write to the same rulesSupportQuery flag, so the delete rules, which run
-        /// second, decide its final value.
+        /// second, keep a false value left by the update rules.
         /// </summary>
         private void ApplyDeleteRules(List<DeleteRules> rules)
         {
             try
             {
                 StringBuilder query = new StringBuilder();
-                rulesSupportQuery = true;
+                rulesSupportQuery = settings.UpdateRuleSettings.metadataRules == null || settings.UpdateRuleSettings.metadataRules.Count == 0 || rulesSupportQuery;
                 int openIndex, closeIndex;
                 string columnName;
                 foreach (DeleteRules rule in rules)
