@@ -160,6 +160,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 {
                                     strResult = _destinationList.GetUserManager().GetUserID(userMappingValue, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ID, ref _createdByErrorCode);
                                     intUserID = Convert.ToInt32(strResult);
+                                    if (intUserID > 0)
+                                    {
+                                        strErrorMessage = string.Empty;
+                                    }
                                 }
 
                                 // When no mapping entry matched, intUserID still holds the earlier
@@ -170,8 +174,8 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 }
                             }
                             // The domain mapping runs whenever a message is still set and no
-                            // alternate was used. The user mapping never clears strErrorMessage,
-                            // so this step runs after it either way.
+                            // alternate was used. The user mapping clears strErrorMessage when it
+                            // resolves a user, and this step then does not run.
                             if (string.IsNullOrEmpty(strErrorMessage) == false && _isAlternateValueUsed == false)
                             {
                                 permissionsMappingSettings = PermissionsMappingSettings.Load(_importSettings.Lookup.DomainTemplateName, false, true);
@@ -216,6 +220,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 {
                                     strResult = _destinationList.GetUserManager().GetUserID(userMappingValue, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ID, ref _createdByErrorCode);
                                     intUserID = Convert.ToInt32(strResult);
+                                    if (intUserID > 0)
+                                    {
+                                        strErrorMessage = string.Empty;
+                                    }
                                 }
 
                                 if (intUserID <= 0)
@@ -246,7 +254,7 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                     if (e.GetContext().IsBatchExecution())
                     {
                         ListFieldInfo property = _destinationList.GetFields().GetItem(StringResources.Current.CreatedByFieldName());
-                        if (string.IsNullOrEmpty(strErrorMessage) && intUserID >= 0 || intUserID >= 0)
+                        if (string.IsNullOrEmpty(strErrorMessage) && intUserID > 0 || intUserID > 0)
                         {
                             e.SetFieldValue(property, strResult);
                         }
@@ -380,6 +388,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 {
                                     strModifiedByResult = _destinationList.GetUserManager().GetUserID(userMappingValue, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ID, ref _modifiedByErrorCode);
                                     intUserID = Convert.ToInt32(strModifiedByResult);
+                                    if (intUserID > 0)
+                                    {
+                                        strErrorMessage = string.Empty;
+                                    }
                                 }
 
                                 if (intUserID <= 0)
@@ -423,6 +435,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 {
                                     strModifiedByResult = _destinationList.GetUserManager().GetUserID(userMappingValue, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ID, ref _modifiedByErrorCode);
                                     intUserID = Convert.ToInt32(strModifiedByResult);
+                                    if (intUserID > 0)
+                                    {
+                                        strErrorMessage = string.Empty;
+                                    }
                                 }
 
                                 if (intUserID <= 0)
@@ -664,9 +680,11 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
             }
             catch (Exception ex)
             {
-                // Exceptions are logged and swallowed. The flags keep the values they held at that
-                // point, so a failure part-way through may leave the item unflagged.
+                // Exceptions are logged, and the item is flagged with the exception message as a
+                // content type error.
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringResources.Current.LogSourceForm(), StringResources.Current.VerifyContentTypeError(), ex.Message);
+                strFCTValue = FormatError(StringResources.Current.ContentTypeLabel(), ex.Message);
+                _isValidationErrorInCT = true;
             }
         }
         /// <summary>
