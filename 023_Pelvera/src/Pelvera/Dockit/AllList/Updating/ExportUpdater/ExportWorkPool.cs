@@ -1112,8 +1112,8 @@ namespace Pelvera.DocKIT.AllList.Updating.ExportUpdater
 
             public bool Equals(ExportSchemaVariation sV)
             {
-                // Two variations count as equal when any single one of the three flags matches.
-                return (textIsVersioning == sV.textIsVersioning || textIsContentApprovalEnabled == sV.textIsContentApprovalEnabled || IsModerationEnabled == sV.IsModerationEnabled);
+                // Two variations count as equal only when all three flags match.
+                return (textIsVersioning == sV.textIsVersioning && textIsContentApprovalEnabled == sV.textIsContentApprovalEnabled && IsModerationEnabled == sV.IsModerationEnabled);
 
 
 
