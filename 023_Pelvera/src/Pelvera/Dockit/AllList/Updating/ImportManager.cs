@@ -341,10 +341,10 @@ namespace Pelvera.DocKIT.AllList.Updating
                                 else
                                 {
                                     // Anything that is not an existing directory is treated as a
-                                    // file. FileInfo.Length throws for a missing file, which lands
-                                    // in the outer catch and stops the remaining paths.
+                                    // file. A missing file adds no size, and its failure text is
+                                    // collected while the remaining paths continue.
                                     oFile = new System.IO.FileInfo(pathVal);
-                                    this.TotalBackupSize += oFile.Length;
+                                    this.TotalBackupSize += oFile.Exists ? oFile.Length : 0;
                                     fileAndFolderError = UploadSingleFile(objMetadataRuleItem, oFile);
                                     if (string.IsNullOrEmpty(fileAndFolderError))
                                     {
@@ -396,9 +396,9 @@ namespace Pelvera.DocKIT.AllList.Updating
             StringBuilder stringBuilder = new StringBuilder();
             try
             {
-                // Directory.GetFiles without a search option returns only files directly inside
-                // the folder, not those in subfolders.
-                fileInfoArray = System.IO.Directory.GetFiles(directoryPath);
+                // Directory.GetFiles with all directories returns files inside the folder and
+                // in its subfolders.
+                fileInfoArray = System.IO.Directory.GetFiles(directoryPath, ImportConstants.AllFiles, System.IO.SearchOption.AllDirectories);
                 exceptionMessage = string.Empty;
                 if (fileInfoArray != null && fileInfoArray.Length > 0)
                 {
