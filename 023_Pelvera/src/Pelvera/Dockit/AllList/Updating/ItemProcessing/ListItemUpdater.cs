@@ -457,10 +457,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ItemProcessing
 						functionValue = ProcessFunctions(settings.Metadata.FolderContentType, lookupRow, out functionMessage);
 						Load_ContentType(functionValue, ContentTypeSource.Function);
 						contentTypeErrorMessage = Get_Content_Type(e, functionValue);
-						// For the Function option the message is always reformatted together with
-						// functionMessage, so it is non-empty even when Get_Content_Type
-						// succeeded. That sends it into the fallback path below.
-						contentTypeErrorMessage = string.Format(ProcessMessage.ProcessStepMsg18, contentTypeErrorMessage, functionMessage);
+						// For the Function option a failure message is reformatted together with
+						// functionMessage before it goes into the fallback path below.
+						if (!string.IsNullOrEmpty(contentTypeErrorMessage))
+							contentTypeErrorMessage = string.Format(ProcessMessage.ProcessStepMsg18, contentTypeErrorMessage, functionMessage);
 						break;
 					case ContentTypeOptions.LookupFile:
 						if (lookupRow != null)
@@ -624,7 +624,7 @@ namespace Pelvera.DocKIT.AllList.Updating.ItemProcessing
 									{
 										mappingColumn = mappingColumns_object_Element;
 
-										if (lookupTable.Columns.Contains(dataColumn.ColumnName))
+										if (lookupTable.Columns.Contains(mappingColumns_object_Element.Source))
 										{
 											columnValue = sourceRow[mappingColumns_object_Element.Source].ToString().Trim();
 										}
