@@ -261,6 +261,7 @@ namespace Pelvera.Dockit.AllList.Updating.Model
                     if (string.Equals(operatorName, Label1962.LabelString, StringComparison.InvariantCultureIgnoreCase) || string.Equals(operatorName, Label1960.LabelString, StringComparison.InvariantCultureIgnoreCase))
                     {
                         fieldValueRelation = fieldValueRelation.Replace(operatorName, "").Trim();
+                        openValueParam = 0;
                     }
 
                     lastLetter = fieldValueRelation.Substring(openValueParam, fieldValueRelation.Length - openValueParam);
