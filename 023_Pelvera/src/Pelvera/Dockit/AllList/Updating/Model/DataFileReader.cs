@@ -219,6 +219,8 @@ namespace Pelvera.Dockit.AllList.Updating.Model
                 // from 2, and startIndex 100 asks from 102.
                 pageableFile.ContentTable = OpenXmlManager.GetExtractedMetadataTable(pageableFile.FileName,
                     pageableFile.SheetName, startIndex + 2, count, ref errorMessage);
+                if (!String.IsNullOrEmpty(errorMessage))
+                    hasErrorsOccurred = true;
             }
             else if (!hasErrorsOccurred)
             {
@@ -271,6 +273,8 @@ namespace Pelvera.Dockit.AllList.Updating.Model
                 try
                 {
                     totalCount = OpenXmlManager.GetRowCount(readableFile.FileName, readableFile.SheetName, ref errorMessage);
+                    if (!String.IsNullOrEmpty(errorMessage))
+                        hasErrorsOccurred = true;
                 }
                 catch (Exception exp)
                 {
@@ -345,6 +349,8 @@ namespace Pelvera.Dockit.AllList.Updating.Model
                 {
                     totalCount = OpenXmlManager.GetRowCount(pageableFile.FileName, pageableFile.SheetName,
                                                            ref errorMessage);
+                    if (!String.IsNullOrEmpty(errorMessage))
+                        hasErrorsOccurred = true;
                 }
                 catch (Exception exp)
                 {
