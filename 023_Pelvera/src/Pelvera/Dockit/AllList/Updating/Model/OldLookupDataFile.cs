@@ -161,8 +161,9 @@ namespace Pelvera.Dockit.AllList.Updating.Model
                 _fileName = metadataFile;
                 _sheetName = sheetName;
 
-                // Loads the whole file and gives no record count. _lookupTable is not replaced
-                // first, so Fill adds rows to any table already loaded.
+                // Loads the whole file and gives no record count. _lookupTable is replaced
+                // first, so Fill does not add rows to a table already loaded.
+                _lookupTable = new DataTable();
                 if (DataFileReader.Fill(this))
                 {
                     if (_lookupTable.Columns.IndexOf(ListManagement.i.е()) == -1)
