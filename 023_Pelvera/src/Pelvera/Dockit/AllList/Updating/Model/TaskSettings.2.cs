@@ -272,7 +272,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
             // When paginating, the full read is skipped so that rows can be loaded a page at a
             // time elsewhere. For an option value not handled above, _updateItems is still null at
             // this point.
-            if (!this.Paginate) this._updateItems.Read();
+            if (!this.Paginate && this._updateItems != null) this._updateItems.Read();
 
         }
 
