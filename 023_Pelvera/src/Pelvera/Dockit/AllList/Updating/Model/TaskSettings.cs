@@ -113,6 +113,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         internal TaskSettings(string taskName, string taskType, string taskSettingsPath) : base(taskName, taskType)
         {
             _updateItems = null;
+            ErrorNumbers.Add(-700); ErrorNumbers.Add(-702); ErrorNumbers.Add(-703); ErrorNumbers.Add(-704);
             //Get the task settings path value here
             TaskSettingsPath = taskSettingsPath;
         }
@@ -212,7 +213,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
             }
 
             // With Paginate set, items are not read here and the caller reads them page by page.
-            if (!Paginate)
+            if (!Paginate && _updateItems != null)
                 _updateItems.Read();
         }
         #endregion Private Methods
