@@ -235,11 +235,10 @@ namespace Pelvera.DocKIT.AllList.Updating
                     if (e.GetService().CanUpdateUserFields())
                     {
                         ListFieldNode item = _siteConnection.GetListFields().GetFieldByInternalName(_n168158aaed90791b9ba99986.__nadfa022e7912413369051655());
-                        // This condition reduces to i >= 0, so the field is written even when
-                        // _status holds an error, as long as no lookup returned a negative id.
-                        // When ImportFolderCreatedBy was set but NoChange was chosen, i stays 0
-                        // and the field is still written.
-                        if ((string.IsNullOrEmpty(_status) && i >= 0) || (i >= 0))
+                        // The field is written only when a lookup resolved a user id. When
+                        // ImportFolderCreatedBy was set but NoChange was chosen, i stays 0
+                        // and the field is not written.
+                        if (i > 0)
                         {
                             e.GetListItem().SetFieldValue(item, _folderCreatedByUserValue);
                         }
@@ -427,8 +426,8 @@ namespace Pelvera.DocKIT.AllList.Updating
                     if (e.GetService().CanUpdateUserFields())
                     {
                         ListFieldNode item = _siteConnection.GetListFields().GetFieldByInternalName(_n168158aaed90791b9ba99986.__n95e989aa20b65b0d0053e940());
-                        // As with CreatedBy, this reduces to j >= 0.
-                        if ((string.IsNullOrEmpty(_status1) && j >= 0) || (j >= 0))
+                        // As with CreatedBy, only a resolved user id is written.
+                        if (j > 0)
                         {
                             e.GetListItem().SetFieldValue(item, _folderModifiedByUserValue);
                         }
@@ -497,11 +496,13 @@ namespace Pelvera.DocKIT.AllList.Updating
                         _returnedContentType = EvaluateContentTypeFunction(_updateSettings.Metadata.FolderContentType, _lookupRow, out _contentTypeFunctionText);
                         SetFolderContentType(_returnedContentType, ContentTypeSource.Function);
                         _folderContentTypeError = ValidateContentType(e, _returnedContentType);
-                        // The function result's error is always wrapped with the function text,
-                        // even when validation returned nothing, so _folderContentTypeError can be
-                        // non-empty on success. That in turn triggers the fallback and failure
-                        // logic below.
-                        _folderContentTypeError = string.Format(_n168158aaed90791b9ba99986.__n3eb92752720878482fca40c9(), _folderContentTypeError, _contentTypeFunctionText);
+                        // The function result's error is wrapped with the function text only
+                        // when validation returned an error, so a valid content type leaves
+                        // _folderContentTypeError empty.
+                        if (!string.IsNullOrEmpty(_folderContentTypeError))
+                        {
+                            _folderContentTypeError = string.Format(_n168158aaed90791b9ba99986.__n3eb92752720878482fca40c9(), _folderContentTypeError, _contentTypeFunctionText);
+                        }
                         break;
 
                     case MetadataContentTypeOptions.LookUpValue:
