@@ -641,16 +641,15 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                       taxonomyFields.Add(field);
                   }
               }
-              // Each taxonomy field is appended once for every list field whose TaxonomyField
-              // equals its Guid. The list can therefore hold the same taxonomy field more than
-              // once, or not at all when nothing points to it.
+              // Every list field whose TaxonomyField equals a taxonomy field's Guid is appended
+              // once, as the hidden note field of that taxonomy field.
               foreach (SharePoint.Remoting.Field taxonomyField in taxonomyFields)
               {
                   foreach (SharePoint.Remoting.Field field in _destinationList.Fields)
                   {
-                      if (taxonomyField.Guid == field.TaxonomyField)
+                      if (taxonomyField.Guid == field.TaxonomyField && !_taxonomyHiddenNoteFields.Contains(field))
                       {
-                          _taxonomyHiddenNoteFields.Add(taxonomyField);
+                          _taxonomyHiddenNoteFields.Add(field);
                       }
                   }
               }
