@@ -481,7 +481,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                         {
                                             actualValue = compiledValue;
                                         }
-                                        else if ((int)actualField.ParentField.DestinationRequestManager.RequestManager.ServerType > 2)
+                                        else if ((actualField.ParentField != null) && ((int)actualField.ParentField.DestinationRequestManager.RequestManager.ServerType > 2))
                                         {
                                             //Not a user supplied value
                                             actualValue = compiledValue;
