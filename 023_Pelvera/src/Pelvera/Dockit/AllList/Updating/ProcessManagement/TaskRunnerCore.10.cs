@@ -211,7 +211,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     {
 
                         if (
-                                ! (String.Equals(_mappingSettings.MetadataSettings.AlternateFileContentApprovalStatus, ContentApprovalStatus.None.ToString(), StringComparison.InvariantCultureIgnoreCase))) 
+                                _mappingSettings != null && ! (String.Equals(_mappingSettings.MetadataSettings.AlternateFileContentApprovalStatus, ContentApprovalStatus.None.ToString(), StringComparison.InvariantCultureIgnoreCase))) 
                         {
                             _contentApprovalStatusErrorDescription =
                                         SetContentApprovalStatus(_mappingSettings.MetadataSettings.AlternateFileContentApprovalStatus, false);
@@ -420,10 +420,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     validationResult = ValidateMetadataRule(out invalidityReason);
                     if (validationResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        // A satisfied rule allows the action only when the update or delete
-                        // setting says "act if satisfied".
-                        if (_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied ||
-                                _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        // A satisfied rule allows the action only when the matching update or
+                        // delete setting says "act if satisfied".
+                        if ((_taskType == TaskKnowing.HTML && _action == ItemActionOptions.Delete) ?
+                                _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied :
+                                _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             _doesRuleAllowToImport = true;
                         }
@@ -628,10 +629,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 else
                                 {
                                     // Any path that is not an existing folder is treated as a
-                                    // file. A missing file makes FileInfo.Length throw, which
-                                    // leaves the loop through the outer catch.
+                                    // file. A missing file adds no size and is reported by
+                                    // AddAttachment.
                                     fileInfo = new FileInfo(fileOrFolderPath);
-                                    _totalSize = _totalSize + fileInfo.Length;
+                                    _totalSize = _totalSize + (fileInfo.Exists ? fileInfo.Length : 0);
                                     returnErrorMessage = AddAttachment(item, fileInfo);
                                     if (string.IsNullOrEmpty(returnErrorMessage))
                                     {
