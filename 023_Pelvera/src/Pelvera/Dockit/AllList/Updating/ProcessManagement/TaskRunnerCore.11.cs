@@ -266,6 +266,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         // Many source columns can map to the same target field. Only the first one
                         // that is not skipped is applied.
                         fieldsProcessed.Add(field);
+                        mappingcol = null;
                         string metadataValue = string.Empty;
                         string errorMesasage = string.Empty;
                         string compiledMetadataValue = string.Empty;
@@ -362,9 +363,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         // mandatory field check.
                         if (!string.IsNullOrEmpty(errorMesasage))
                         {
-                            // mappingcol is declared outside the loop and never reset. A column
-                            // with no mapping match can therefore fall back to the default of an
-                            // earlier column's mapping.
+                            // mappingcol is reset for each column, so only this column's own
+                            // mapping can supply a default value.
                             if (mappingcol != null)
                             {
                                 //if default value is not configured in the mapping 
@@ -395,6 +395,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     string ssiteResult = XPlicaListFieldValue.Resolved;
                                     foreach (string user in users)
                                     {
+                                        checkUserLogin = user;
                                         //usertemplatesettings 
                                         this._permissionMappingSettings = PermissionsMappingSettings.CreateInstance(_taskSettings.Lookup.UserTemplateName, true, false, false);
                                         #region User Template
@@ -435,12 +436,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                             {
                                                 List<MappingDomains> _domainList = _permissionMappingSettings.PermissionsMapping.DomainsList;
                                                 NTFSAttributeReader ntfsAttribute = new NTFSAttributeReader();
-                                                string userDomain = ntfsAttribute.GetUserDomain(user);
-                                                string userLogin = ntfsAttribute.GetUserName(user);
-                                                // The domain step starts again from the raw name, so
-                                                // a name mapped by the user template is overwritten
-                                                // whenever a domain template is loaded.
-                                                checkUserLogin = user;
+                                                string userDomain = ntfsAttribute.GetUserDomain(checkUserLogin);
+                                                string userLogin = ntfsAttribute.GetUserName(checkUserLogin);
+                                                // The domain step works on the name as mapped so far
+                                                // by the user template, or on the raw name.
                                                 foreach (MappingDomains domains in _domainList)
                                                 {
                                                     string[] stringSeparators = new string[] { "," };
