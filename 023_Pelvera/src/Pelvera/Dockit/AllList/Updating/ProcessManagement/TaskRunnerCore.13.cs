@@ -238,11 +238,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     {
                         ImportField fileCreatedBy = _destinationList.GetFieldInfoByName(Constants._FileCreatedBy);
 
-                        // Both halves of this condition reduce to Id >= 0, so the value is written
-                        // whenever the lookup did not return a negative ID. That includes Id 0
-                        // when no lookup ran, for example with DoNotUpdate or no metadata row, and
-                        // then _fileCreatedById still holds whatever the previous item left in it.
-                        if ((string.IsNullOrEmpty(result) && ((Id >= 0))) || Id >= 0)
+                        // Both halves of this condition reduce to Id > 0, so the value is written
+                        // only when a lookup resolved a positive ID. An unresolved or skipped
+                        // created-by, for example with DoNotUpdate or no metadata row, is never
+                        // written.
+                        if ((string.IsNullOrEmpty(result) && ((Id > 0))) || Id > 0)
                         {
                             item.AssignValue(fileCreatedBy, _fileCreatedById);
                         }
