@@ -99,7 +99,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 								{
 									errorVal = i.ej() + _taskSettings.Metadata.FolderCreatedDate + i.nr() + ex.Message + i.fi() + StringFormat.Quotes(dateVal);
 									// A failed parse falls back to the current time, not MinValue.
-									// The modified-date branch falls back to MinValue instead.
+									// The modified-date branch does the same.
 									_folderTimeCreated = DateTime.Now;
 								}
 							}
@@ -291,9 +291,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 								catch (System.Exception ex)
 								{
 									errorVal = i.ej() + _taskSettings.Metadata.FolderModifiedDate + i.nr() + ex.Message + i.fi() + StringFormat.Quotes(dateVal);
-									// Unlike the created-date branch, a failed parse leaves
-									// MinValue here.
-									_folderTimeLastModified = DateTime.MinValue;
+									// As in the created-date branch, a failed parse falls back
+									// to the current time.
+									_folderTimeLastModified = DateTime.Now;
 								}
 							}
 							break;
@@ -310,10 +310,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 							catch (System.Exception ex)
 							{
 								errorVal = i.np() + ex.Message + i.nq() + addString + i.ek();
-								// On failure the local value is reset while the UTC value keeps
-								// what it held before, so the write below may still take the UTC
-								// branch.
-								_folderTimeLastModified = DateTime.MinValue;
+								// Resetting to MinValue makes the write below use the locally held
+								// modified date.
+								_folderTimeLastModifiedUtc = DateTime.MinValue;
 							}
 							break;
 
