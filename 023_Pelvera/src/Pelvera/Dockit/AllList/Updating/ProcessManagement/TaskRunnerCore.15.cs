@@ -306,7 +306,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         Field createdByField = _destinationList.Fields.Load(i.fc());
                         if ((string.IsNullOrEmpty(errorMessage) && result >= 0) || result >= 0)
                         {
-                            targetFolder.Properties.AddPropertyValue(createdByField, _fileCreatedById);
+                            targetFolder.Properties.AddPropertyValue(createdByField, _folderCreatedById);
                         }
                     }
                 }
@@ -422,7 +422,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     modifiedByValue = _folderModifiedBy;
                     if (!string.IsNullOrEmpty(errorMessage) && (_mappingSettings != null) && _taskType == i.қ())
                     {
-                        if (!string.Equals(_mappingSettings.MetadataSettings.AlternateFileModifiedBy, i.і(), StringComparison.InvariantCultureIgnoreCase))
+                        if (!string.Equals(_mappingSettings.MetadataSettings.AlternateFolderModifiedBy, i.і(), StringComparison.InvariantCultureIgnoreCase))
                         {
 
                             if (_haveMappeduser)
@@ -558,7 +558,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
                         if ((string.IsNullOrEmpty(errorMessage) && result >= 0) || result >= 0)
                         {
-                            targetFolder.Properties.AddPropertyValue(modifiedByField, _fileModifiedById);
+                            targetFolder.Properties.AddPropertyValue(modifiedByField, _folderModifiedById);
                         }
                     }
                     // A warning stores the bare message and returns without setting
