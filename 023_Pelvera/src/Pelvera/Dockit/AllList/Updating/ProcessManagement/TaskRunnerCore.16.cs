@@ -400,8 +400,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                 }
                 if (!string.IsNullOrEmpty(compiledMetadataName))
                 {
-                    // This reuses whatever user template is loaded in _permissionMappingSettings
-                    // from earlier work. It is not loaded here.
+                    // The user template is loaded here, as in SetMetadataValues, so a domain
+                    // template left in _permissionMappingSettings by earlier work is not used.
+                    _permissionMappingSettings = PermissionsMappingSettings.CreateInstance(_taskSettings.Lookup.UserTemplateName, true, false, false);
                     if (_permissionMappingSettings != null)
                     {
                         if (_permissionMappingSettings.PermissionsMapping.UsersList.Count > 0)
@@ -423,12 +424,12 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     }
                     if (!string.IsNullOrEmpty(compiledMetadataName))
                     {
-                        _permissionMappingSettings = PermissionsMappingSettings.CreateInstance(_taskSettings.Lookup.DomainTemplateName, false, true, false);
-                        if (_permissionMappingSettings != null)
+                        var domainMappingSettings = PermissionsMappingSettings.CreateInstance(_taskSettings.Lookup.DomainTemplateName, false, true, false);
+                        if (domainMappingSettings != null)
                         {
-                              if (_permissionMappingSettings.PermissionsMapping.DomainsList.Count > 0)
+                              if (domainMappingSettings.PermissionsMapping.DomainsList.Count > 0)
                               {
-                              List<MappingDomains> domainMapping = _permissionMappingSettings.PermissionsMapping.DomainsList;
+                              List<MappingDomains> domainMapping = domainMappingSettings.PermissionsMapping.DomainsList;
                               string updatedDomain = string.Empty;
                               NTFSAttributeReader fileHelper = new NTFSAttributeReader();
                               string metadataValueUserDomain = fileHelper.GetUserDomain(metadataValue);
