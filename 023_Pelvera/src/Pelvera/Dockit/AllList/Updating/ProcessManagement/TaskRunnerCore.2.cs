@@ -336,11 +336,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 {
                                     if (!string.IsNullOrEmpty(folder.Properties[field.InternalName].ToString()))
                                     {
-                                        // Currency is rounded to a whole number, for example 12.5
-                                        // becomes 12 because of banker's rounding, and 13.5
-                                        // becomes 14. A value outside the Int32 range throws, and
-                                        // the remaining fields of this item are not copied.
-                                        _metadataRuleRow[field.InternalName + Updating.ListManagement.Resources.FORMAT_VALUE] = Convert.ToInt32(double.Parse(folder.Properties[field.InternalName].ToString()));
+                                        // Currency is kept as a double, so any fractional amount
+                                        // is preserved.
+                                        _metadataRuleRow[field.InternalName + Updating.ListManagement.Resources.FORMAT_VALUE] = double.Parse(folder.Properties[field.InternalName].ToString());
                                     }
                                     else
                                     {
@@ -438,7 +436,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     {
                                         if (!string.IsNullOrEmpty(item.Properties[field.InternalName].ToString()))
                                         {
-                                            _metadataRuleRow[field.InternalName + Updating.ListManagement.Resources.FORMAT_VALUE] = Convert.ToInt32(double.Parse(item.Properties[field.InternalName].ToString()));
+                                            _metadataRuleRow[field.InternalName + Updating.ListManagement.Resources.FORMAT_VALUE] = double.Parse(item.Properties[field.InternalName].ToString());
                                         }
                                         else
                                         {
