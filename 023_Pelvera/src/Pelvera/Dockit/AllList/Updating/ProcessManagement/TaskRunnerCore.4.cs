@@ -420,13 +420,14 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         catch (Exception ex)
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Localization.UpdateProcess, Localization.CategroyUpdate, Localization.Destination_Library_URL, ex.Message);
+                            continue;
                         }
 
                         _actionName = Localization.FileUpdateAction;
                         _actionDestination = _destinationPath;
                         _actionBaseUrl = _destinationPath;
 
-                        if ((prevDesUrl == String.Empty) || ((String.Compare(prevDesUrl, _destinationPath, true, CultureInfo.InvariantCulture) != 0) && !StringFormat.IsLike(_destinationPath.ToLower(), prevDesUrl.ToLower() + Localization.Asterisk)))
+                        if ((prevDesUrl == String.Empty) || ((String.Compare(prevDesUrl, _destinationPath, true, CultureInfo.InvariantCulture) != 0) && !StringFormat.IsLike(_destinationPath.ToLower(), prevDesUrl.ToLower() + Localization.ForwardSlash + Localization.Asterisk)))
                         {
                             updelquery = String.Empty;
                             try
