@@ -443,11 +443,21 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                                 if (_taskType == ListManagement.DeleteTaskRunner.TaskType || _deleteOption == FolderDeleteOption.DeleteAll)
                                                 {
                                                     result = folder.DeleteFolder();
-                                                    _totalFolders++;
-                                                    _folderDeleted++;
-                                                    _actionRemarks = "";
-                                                    _actionInfo = "";
-                                                    _actionStatus = AppResource.RS_FolderDeleted;
+                                                    if (!result)
+                                                    {
+                                                        _folderErrors++;
+                                                        _actionResult = -800;
+                                                        _actionStatus = AppResource.RS_GeneralError;
+                                                        _actionRemarks = AppResource.RP_DeleteFolder_Error;
+                                                    }
+                                                    else
+                                                    {
+                                                        _totalFolders++;
+                                                        _folderDeleted++;
+                                                        _actionRemarks = "";
+                                                        _actionInfo = "";
+                                                        _actionStatus = AppResource.RS_FolderDeleted;
+                                                    }
                                                 }
                                             }
                                             catch (Exception ex)
