@@ -519,9 +519,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                             secondValueHolder = ValueFromSource(secondValueHolder.Substring(0, secondValueHolder.LastIndexOf('.')), "Metadata", sourceRow);
                                             // Metadata dates are read with dateFormat, which is
                                             // set only for day functions. An empty dateFormat
-                                            // makes ParseExact throw, and this is logged as a
-                                            // formula error.
-                                            if (string.Equals(dateFormat, "Server Regional setting", StringComparison.InvariantCultureIgnoreCase))
+                                            // falls back to parsing with the invariant culture.
+                                            if (string.IsNullOrEmpty(dateFormat) || string.Equals(dateFormat, "Server Regional setting", StringComparison.InvariantCultureIgnoreCase))
                                             {
                                                 secondDateTime = DateTime.Parse(secondValueHolder, CultureInfo.InvariantCulture);
                                             }
