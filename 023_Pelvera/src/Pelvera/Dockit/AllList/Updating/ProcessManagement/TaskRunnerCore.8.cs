@@ -195,7 +195,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                         if (_x64updater != null && _x64updater.CanUpdateSystemMetadata)
                                         {
                                             // get all terms by label for the given termStoreId and termStoreLCID.
-                                            Pelvera.XPlica.Exporting.XPlicaListManagement14.TermDetails[] termDetails = _x64updater.GetTermsByLabel(field.ListInfo.Web.TargetDetails.TempSite.TermStoreManager.DefaultKeywordTermStore.Guid, field.CultureLCID, labelWithPath, rowLimit);
+                                            Pelvera.XPlica.Exporting.XPlicaListManagement14.TermDetails[] termDetails = _x64updater.GetTermsByLabel(field.ListInfo.Web.TargetDetails.TempSite.TermStoreManager.DefaultKeywordTermStore.Guid, field.CultureLCID, splitedtaxonomyFieldValue, rowLimit);
 
                                             Pelvera.XPlica.Exporting.XPlicaListManagement14.TermDetails termToBeAdded = null;
                                             if (termDetails != null && termDetails.Length > 0)
