@@ -352,9 +352,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             }
                             else if (mapping.Type == ExportSourceType.NumberField)
                             {
-                                // Number fields are typed as int here, so decimal values cannot be
-                                // held exactly in this column.
-                                _metadataRuleTable.Columns.Add(new DataColumn(mapping.InternalName + "Formula", typeof(int)));
+                                // Number fields are typed as double here, so decimal values can be
+                                // held in this column.
+                                _metadataRuleTable.Columns.Add(new DataColumn(mapping.InternalName + "Formula", typeof(double)));
                             }
                             else if (mapping.Type == ExportSourceType.CurrencyField)
                             {
@@ -455,11 +455,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                             DateTime date = DateTime.MinValue;
                                             // Any value that parses as a date is treated as a UTC
                                             // date, whatever the column type. For example,
-                                            // "2020-01-02" becomes 2020-01-02T00:00:00Z. Only a
-                                            // closing quote is appended after the value.
+                                            // "2020-01-02" becomes 2020-01-02T00:00:00Z. The
+                                            // value is wrapped in quotes.
                                             if (DateTime.TryParse(subrules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out date))
                                             {
-                                                eRules.InternalRule = eRules.InternalRule + subrules.Relation + "[" + subrules.InternalName + "]" + " " + subrules.Operator + " " + date.ToString("s") + "Z" + "'";
+                                                eRules.InternalRule = eRules.InternalRule + subrules.Relation + "[" + subrules.InternalName + "]" + " " + subrules.Operator + " " + "'" + date.ToString("s") + "Z" + "'";
                                                 break;
                                             }
                                             else
