@@ -334,11 +334,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
                         // A failed status is retried with the alternate status from the mapping
                         // settings. If that succeeds, the failure is kept only as a warning text.
-                        // This dereferences _mappingSettings, which can be null for the task type
-                        // with no mapping settings.
+                        // A task type with no mapping settings has no alternate status and takes
+                        // the warning branch, as for the file.
                         if ((!string.IsNullOrEmpty(this._contentApprovalStatusErrorDescription)))
                         {
-                            if ((!string.Equals(this._mappingSettings.MetadataSettings.AlternateFolderContentApprovalStatus, i.і(), StringComparison.InvariantCultureIgnoreCase)))
+                            if ((this._mappingSettings != null) && (!string.Equals(this._mappingSettings.MetadataSettings.AlternateFolderContentApprovalStatus, i.і(), StringComparison.InvariantCultureIgnoreCase)))
                             {
                                 this._contentApprovalStatusErrorDescription = this.SetContentApprovalStatus(this._mappingSettings.MetadataSettings.AlternateFolderContentApprovalStatus, true);
                                 if (string.IsNullOrEmpty(this._contentApprovalStatusErrorDescription))
