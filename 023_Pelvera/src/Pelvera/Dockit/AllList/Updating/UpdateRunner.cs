@@ -334,13 +334,13 @@ namespace Pelvera.DocKIT.AllList.Updating
 
                             try
                             {
-                                // An exception here is swallowed, and ret keeps the value it had
-                                // before the call.
+                                // An exception here is swallowed, and ret is set to false.
                                 ret = lookupFolder.CreateInDestination(MigrationSettings.XmlAttributeParameter.dirParam);
                                 lookupFolder.ResetStatus();
                             }
                             catch (Exception)
                             {
+                                ret = false;
                             }
 
                             if (ret)
@@ -350,9 +350,9 @@ namespace Pelvera.DocKIT.AllList.Updating
                                 resultStatus = 5;
                                 lookupIncompleteStatus = MigrationSettings.LocalizedResStrings.Current.ProcessingStatusDescription.CreatedDummy;
                                 lookupSuccessCount++; lookupFoldersCreatedCount++;
-                                // Points the cached path at the newest created folder, so the next
-                                // row's GetParentObject compares against it.
-                                _recentCalculatedFolderPath = lookupFolder.GetServerRelativeUrl();
+                                // Clears the cached path, so the next row's GetParentObject looks
+                                // up its parent afresh.
+                                _recentCalculatedFolderPath = string.Empty;
 
                                 UpdateBatchSettingsEvent();
                                 UpdateProgressBar();
@@ -477,11 +477,21 @@ namespace Pelvera.DocKIT.AllList.Updating
                                                 if (_currentModule == MigrationSettings.Constants.ModuleEnum.Document || _folderDeleteOption == FolderDeleteOption.None)
                                                 {
                                                     ret = lookupFolder.Delete();
-                                                    lookupSuccessCount++;
-                                                    lookupFoldersDeletedCount++;
-                                                    lookupErrorMessage = string.Empty;
-                                                    lookupExceptionMessage = string.Empty;
-                                                    lookupIncompleteStatus = MigrationSettings.LocalizedResStrings.Current.ProcessingStatusDescription.DeletedFolder;
+                                                    if (ret)
+                                                    {
+                                                        lookupSuccessCount++;
+                                                        lookupFoldersDeletedCount++;
+                                                        lookupErrorMessage = string.Empty;
+                                                        lookupExceptionMessage = string.Empty;
+                                                        lookupIncompleteStatus = MigrationSettings.LocalizedResStrings.Current.ProcessingStatusDescription.DeletedFolder;
+                                                    }
+                                                    else
+                                                    {
+                                                        lookupFolderFailureCount++;
+                                                        resultStatus = -800;
+                                                        lookupIncompleteStatus = MigrationSettings.LocalizedResStrings.Current.ProcessingStatusDescription.DeleteFolderFailed;
+                                                        lookupErrorMessage = exceptionMessage;
+                                                    }
                                                 }
                                             }
                                             catch (Exception ex)
