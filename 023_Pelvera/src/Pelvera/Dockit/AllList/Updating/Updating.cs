@@ -72,9 +72,8 @@ namespace Pelvera.DocKIT.AllList.Updating
 
                             folder = currentSite.GetFolder(processedPath);
 
-                            // A failure on one segment is logged and does not clear process. The
-                            // loop goes on with the next segment, and the method can still report
-                            // success.
+                            // A failure on one segment is logged and clears process. The loop
+                            // then stops, and the method reports failure.
                             try
                             {
                                 if (!folder.Exists())
@@ -84,6 +83,8 @@ namespace Pelvera.DocKIT.AllList.Updating
                             }
                             catch (Exception exception)
                             {
+                                process = false;
+
                                 Logger.GetLog().WriteToLog(
                                     Constants.OperationProcessFolder,
                                     Constants.ProcessingError,
