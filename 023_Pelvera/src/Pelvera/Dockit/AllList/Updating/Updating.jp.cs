@@ -34,7 +34,7 @@ namespace Pelvera.DocKIT.AllList.Updating
 
                     // Clears the action date so a value left from an earlier item cannot reach the
                     // history check below. Only the CurrentDateTime option sets it again.
-                    actionCreatedDate = tStart.ToUniversalTime();
+                    actionCreatedDate = tStart;
                     // On Action type, set the 'Created date'
                     SystemDateUpdateOptions option = config.Metadata.FileCreatedDateOptions;
                     switch (option)
