@@ -155,10 +155,9 @@ namespace nxZDiZ
                             }
                             if (!string.IsNullOrEmpty(destinationAccount))
                             {
-                                // A matched mapping triggers another lookup of the alternate
-                                // account, not of destinationAccount. Whatever that returns
-                                // becomes userID.
-                                this.ey = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.dv.MetadataSettings.AlternateFolderCreatedBy, UserIDQueryType.LoginName);
+                                // A matched mapping triggers a lookup of destinationAccount.
+                                // Whatever that returns becomes userID.
+                                this.ey = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(destinationAccount, UserIDQueryType.LoginName);
                                 userID = Convert.ToInt32(this.ey);
                             }
                             // If nothing matched, userID is whatever remained from the last
