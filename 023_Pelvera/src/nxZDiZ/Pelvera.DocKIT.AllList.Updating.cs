@@ -229,10 +229,12 @@ namespace nxZDiZ
 									}
 								}
 
-								// When no user mapping matches, mappedUser stays empty and the
-								// field is converted as empty; that result then decides whether
-								// the domain step runs.
-								errorMessage = mm(item, field, mappedUser, out convertedValue);
+								// When no user mapping matches, mappedUser stays empty and no
+								// conversion is tried, so the domain step still runs.
+								if (!string.IsNullOrEmpty(mappedUser))
+								{
+									errorMessage = mm(item, field, mappedUser, out convertedValue);
+								}
 							}
 						}
 
