@@ -188,7 +188,7 @@ namespace nxZDiZ
                         _MdRule.Metadata.FolderCreatedBy = _remoteEvent.MetadataSettings.FolderCreatedBy;
 
                         // File Modified By
-                        _MdRule.Metadata.ImportFolderModifiedBy = _remoteEvent.MetadataSettings.ImportFileModifiedBy;
+                        _MdRule.Metadata.ImportFolderModifiedBy = _remoteEvent.MetadataSettings.ImportFolderModifiedBy;
                         _MdRule.Metadata.FolderModifiedByOptions = _remoteEvent.MetadataSettings.FolderModifiedByOptions;
                         _MdRule.Metadata.FolderModifiedBy = _remoteEvent.MetadataSettings.FolderModifiedBy;
 
