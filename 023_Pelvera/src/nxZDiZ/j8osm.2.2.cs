@@ -352,7 +352,7 @@ namespace nxZDiZ
                     // minDate is always MinValue here. Setting l1yHZ to it marks that no
                     // source-document date was read, and the write step further down depends on
                     // that.
-                    l1yHZ = minDate.ToUniversalTime();
+                    l1yHZ = minDate;
                     SystemDateUpdateOptions createdOption = gl.Metadata.FileCreatedDateOptions;
                     switch (createdOption)
                     {
@@ -623,9 +623,9 @@ namespace nxZDiZ
                                 parts[3] = modifiedSource;
                                 parts[4] = a.y.yt();
                                 modifiedError = string.Concat(parts);
-                                // A failure sets dl, not dm, so dm keeps whatever value it held
-                                // before.
-                                dl = DateTime.MinValue;
+                                // A failure clears dm, so no earlier value is written for this
+                                // item.
+                                dm = DateTime.MinValue;
                             }
                             break;
                         default:
