@@ -129,11 +129,11 @@ namespace nxZDiZ
             }
             else if (dv != null)
             {
-                itg8QZ = jw(true);
                 fl.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
                 fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
                 fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
                 fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
+                itg8QZ = jw(true);
             }
 
             // The status is resolved from settings only when jw found no error. Otherwise ff and
@@ -253,9 +253,9 @@ namespace nxZDiZ
 
             if (hasLookupColumns)
             {
-                // Unlike the list-item overload, this call runs even when fe is null. It also
-                // overwrites LzuhVZ, which discards messages from the earlier steps.
-                LzuhVZ = jm(file, fe, out ea);
+                // Unlike the list-item overload, this call runs even when fe is null. Its result
+                // is merged into LzuhVZ, keeping messages from the earlier steps.
+                LzuhVZ = kp(LzuhVZ, jm(file, fe, out ea));
                 ubryP = ubryP || LzuhVZ != string.Empty;
             }
         }
@@ -367,8 +367,8 @@ namespace nxZDiZ
                 fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
                 fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
                 fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
-                // Here jw runs after dv's approval settings are copied into fl. In the file
-                // overload it runs before the copy, so jw sees the previous settings there.
+                // Here jw runs after dv's approval settings are copied into fl, as in the file
+                // overload.
                 itg8QZ = jw(true);
             }
 
