@@ -660,6 +660,7 @@ namespace nxZDiZ
                     catch (Exception error)
                     {
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arf(), error.Message);
+                        continue;
                     }
 
                     jj = b.y.arh();
