@@ -49,13 +49,12 @@ namespace nxZDiZ
                             break;
                         case Pelvera.DocKIT.Controls.SystemUserUpdateOptions.LookupFile:
                             // With no lookup row, this case sets no error and no id. The author
-                            // field is then still written with whatever dv already held, because
-                            // the write at the end tests only createdById >= 0, and 0 passes.
+                            // field is then left unwritten, because the write at the end
+                            // requires createdById > 0.
                             if (this.en != null)
                             {
-                                // When the column is missing, an error is recorded but the lookup
-                                // below still runs with the previous eKgRG. A successful resolve
-                                // later overwrites that column error.
+                                // When the column is missing, an error is recorded and the lookup
+                                // below is skipped.
                                 if (this.ooBIY.Columns.Contains(this.gl.Metadata.FileCreatedBy))
                                 {
                                     this.eKgRG = this.en[this.gl.Metadata.FileCreatedBy].ToString();
@@ -64,11 +63,14 @@ namespace nxZDiZ
                                 {
                                     createdByError = a.y.yo() + this.gl.Metadata.FileCreatedBy + a.y.yp();
                                 }
-                                this.dv = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
-                                createdById = System.Convert.ToInt32(this.dv);
-                                if (createdById <= 0)
+                                if (string.IsNullOrEmpty(createdByError))
                                 {
-                                    createdByError = a.y.ajv() + Pelvera.Windows.Application.Text.StringFormat.Quotes(this.eKgRG);
+                                    this.dv = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.eKgRG, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dy);
+                                    createdById = System.Convert.ToInt32(this.dv);
+                                    if (createdById <= 0)
+                                    {
+                                        createdByError = a.y.ajv() + Pelvera.Windows.Application.Text.StringFormat.Quotes(this.eKgRG);
+                                    }
                                 }
                             }
                             break;
@@ -137,6 +139,10 @@ namespace nxZDiZ
                             {
                                 createdByError = a.y.ajx() + createdBy + a.y.aka();
                             }
+                            else
+                            {
+                                createdByError = string.Empty;
+                            }
                         }
                         // Domain mapping runs only if the user mapping did not produce an id. Its
                         // error message uses the same text as the user-mapping failure.
@@ -199,14 +205,13 @@ namespace nxZDiZ
                     }
                     // The field is written only when the item reports the check from KsvQaZ as
                     // true. The write happens even when an error is pending, provided the id is
-                    // non-negative.
+                    // positive.
                     if (itemUpdate.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 authorField = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ί());
                         // The first clause adds nothing to the second. The write depends only on
-                        // createdById >= 0, so an id of 0 is still written. The editor block below
-                        // requires > 0.
-                        if ((string.IsNullOrEmpty(createdByError) && createdById >= 0) || createdById >= 0)
+                        // createdById > 0, as in the editor block below.
+                        if ((string.IsNullOrEmpty(createdByError) && createdById > 0) || createdById > 0)
                         {
                             itemUpdate.__n0dbb4f2970696647f5a04bd4(authorField, this.dv);
                         }
@@ -256,11 +261,14 @@ namespace nxZDiZ
                                 {
                                     modifiedByError = a.y.yo() + this.gl.Metadata.FileModifiedBy + a.y.yp();
                                 }
-                                this.dw = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
-                                modifiedById = System.Convert.ToInt32(this.dw);
-                                if (modifiedById <= 0)
+                                if (string.IsNullOrEmpty(modifiedByError))
                                 {
-                                    modifiedByError = a.y.akc() + Pelvera.Windows.Application.Text.StringFormat.Quotes(this.dx);
+                                    this.dw = this.gp.KsvQaZ().__nd32e3d5cfe2500e731783c59(this.dx, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.LoginName, ref this.dz);
+                                    modifiedById = System.Convert.ToInt32(this.dw);
+                                    if (modifiedById <= 0)
+                                    {
+                                        modifiedByError = a.y.akc() + Pelvera.Windows.Application.Text.StringFormat.Quotes(this.dx);
+                                    }
                                 }
                             }
                             break;
@@ -329,6 +337,10 @@ namespace nxZDiZ
                             {
                                 modifiedByError = a.y.akg() + modifiedBy + a.y.aka();
                             }
+                            else
+                            {
+                                modifiedByError = string.Empty;
+                            }
                         }
                         if (!string.IsNullOrEmpty(modifiedByError) && !this.dj)
                         {
@@ -381,7 +393,7 @@ namespace nxZDiZ
                     if (itemUpdate.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
                     {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 editorField = this.gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.Ώ());
-                        // Unlike the author field, the editor is written only for a strictly
+                        // As for the author field, the editor is written only for a strictly
                         // positive id.
                         if ((string.IsNullOrEmpty(modifiedByError) && modifiedById > 0) || modifiedById > 0)
                         {
