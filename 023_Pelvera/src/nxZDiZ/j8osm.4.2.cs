@@ -116,10 +116,9 @@ namespace nxZDiZ
                         this.gl.Metadata.ImportFolderCreatedBy = this.cz.MetadataSettings.ImportFolderCreatedBy;
                         this.gl.Metadata.FolderCreatedByOptions = this.cz.MetadataSettings.FolderCreatedByOptions;
                         this.gl.Metadata.FolderCreatedBy = this.cz.MetadataSettings.FolderCreatedBy;
-                        // The modified-by import flag is taken from the file setting
-                        // ImportFileModifiedBy, not from a folder setting, so changing the file
-                        // option also changes folders.
-                        this.gl.Metadata.ImportFolderModifiedBy = this.cz.MetadataSettings.ImportFileModifiedBy;
+                        // The modified-by import flag is taken from the folder setting
+                        // ImportFolderModifiedBy.
+                        this.gl.Metadata.ImportFolderModifiedBy = this.cz.MetadataSettings.ImportFolderModifiedBy;
                         this.gl.Metadata.FolderModifiedByOptions = this.cz.MetadataSettings.FolderModifiedByOptions;
                         this.gl.Metadata.FolderModifiedBy = this.cz.MetadataSettings.FolderModifiedBy;
                         this.im(e);
@@ -634,10 +633,9 @@ namespace nxZDiZ
             {
                 System.String createdValue = "";
                 System.String createdError = "";
-                // The created date sets dj to true but the modified date sets it to false, so a
-                // created-date message is never flagged as an error unless the settings check
-                // fails.
-                this.dj = true;
+                // Both dates start with dj false, so a date message is flagged as an error unless
+                // an alternate value marks it as a warning.
+                this.dj = false;
                 this.dg = false;
                 this.RHTEP = "";
                 createdError = this.nZG2jZ(false, true);
@@ -840,7 +838,7 @@ namespace nxZDiZ
                             break;
                         case Pelvera.DocKIT.Controls.SystemDateUpdateOptions.FromColumn:
                             // Unlike the created date, a missing row leaves the modified date at
-                            // Now, while a parse failure sets it to MinValue.
+                            // Now; a parse failure also falls back to Now.
                             this.dp = System.DateTime.Now;
                             if ((null != this.en))
                             {
@@ -876,7 +874,7 @@ namespace nxZDiZ
                                                 + (ex.Message 
                                                 + (a.y.zd() 
                                                 + Pelvera.Windows.Application.Text.StringFormat.Quotes(modifiedValue)))))));
-                                    this.dp = System.DateTime.MinValue;
+                                    this.dp = System.DateTime.Now;
                                 }
                             }
                             break;
