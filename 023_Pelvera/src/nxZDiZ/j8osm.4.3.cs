@@ -271,6 +271,10 @@ namespace nxZDiZ
             {
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ui(), u.akv(), ex.Message);
             }
+            finally
+            {
+                fq.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
+            }
             return string.Empty;
         }
         
