@@ -363,7 +363,7 @@ namespace nxZDiZ
                     // This seeds l1yHZ from DateTime.MinValue, so only the Original cases below
                     // replace it with a real date from the item. The check further down relies on
                     // that.
-                    l1yHZ = baseDate.ToUniversalTime();
+                    l1yHZ = baseDate;
 
                     Pelvera.DocKIT.Controls.MetadataSystemDateUpdateOptions options = gn.Metadata.FileCreatedDateOptions;
                     switch (options)
