@@ -401,7 +401,7 @@ namespace nxZDiZ
                         try
                         {
                             // Reading row["Path"] throws when the column is absent. That failure
-                            // is only logged, and gi keeps its previous value.
+                            // is logged and the row is skipped.
                             gi = (DBNull.Value.Equals(row["Path"])) ? "" : row["Path"].ToString();
                             // ka turns the raw path into the form used for the site and target
                             // matching below.
@@ -429,10 +429,10 @@ namespace nxZDiZ
                                 "nxZDiZ.ExecUpdateDataSource",
                                 "Error On Reading Row Data for Path, ",
                                 xs.Message);
+                            continue;
                         }
                         
-                        // fe and fi are set to the row's path again here, because the reset above
-                        // is skipped when the path read fails.
+                        // fe and fi are set to the row's path again here.
                         fd = a.y.aei();
                         fe = gi;
                         fi = gi;
@@ -878,8 +878,8 @@ namespace nxZDiZ
 		  	__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = null;
 
             fj = gv;
-					// A target of any other kind leaves folder null, and the code below then uses
-					// folder without checking for null.
+					// A target of any other kind leaves folder null, and the row is then reported
+					// as a missing folder.
 					if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList )
 					{            
 						__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list = targetResult as __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;	
@@ -897,6 +897,12 @@ namespace nxZDiZ
 						folder = item.xmaZdZ().TsD6oZ();					
 					    fi = folder.__na125081a0ea7a5c88b26f709();
             }
+
+					if (folder == null)
+					{
+						ApplyUpdateProcess(Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown, null);
+						return false;
+					}
 
 					// FileLoc is relative to the resolved folder and is joined on with "/". A
 					// missing subfolder is always created here, without checking
@@ -970,7 +976,7 @@ namespace nxZDiZ
         
         /// <summary>
         /// Sends the action to the folder handler for lists and folders, or to the item handler for
-        /// single items. The object passed in is disposed afterwards. An Unknown target is reported
+        /// single items. The object passed in is disposed afterwards unless it is the cached target. An Unknown target is reported
         /// as a missing folder with code -702.
         /// </summary>
         private void ApplyUpdateProcess(Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType remoteObjectType, object targetResult)
@@ -985,7 +991,7 @@ namespace nxZDiZ
                     // not on the object that was passed in.
                     __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.TsD6oZ() : (targetResult as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a );
                     jp( gx,folder,true,true);                        
-                    if (folder != null)
+                    if (folder != null && !object.ReferenceEquals(folder, gc))
                     {
                         folder.Dispose();
                         folder = null; 
