@@ -91,7 +91,7 @@ namespace nxZDiZ {
                             // When the alternate user resolves, the error becomes an informational
                             // note naming that user. Setting eg to true keeps both mappings from
                             // overriding it.
-                            if (string.IsNullOrEmpty(createdByError)) {
+                            if ((this.er != u.ahc())) {
                                 createdByError = (createdByError 
                                             + (u.ajj() 
                                             + (this.dv.MetadataSettings.AlternateFileCreatedBy + u.ajk())));
@@ -121,6 +121,9 @@ namespace nxZDiZ {
                                 if ((this.er == u.ahc())) {
                                     createdByError = (u.ajy() 
                                                 + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(destinationUserName));
+                                }
+                                else {
+                                    createdByError = "";
                                 }
                             }
                         }
@@ -229,7 +232,7 @@ namespace nxZDiZ {
                                 modifiedByError = (u.ake() 
                                             + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(this.dv.MetadataSettings.AlternateFileModifiedBy));
                             }
-                            if (string.IsNullOrEmpty(modifiedByError)) {
+                            if ((this.es != u.ahc())) {
                                 modifiedByError = (modifiedByError 
                                             + (u.ajj() 
                                             + (this.dv.MetadataSettings.AlternateFileModifiedBy + u.ajk())));
@@ -251,6 +254,9 @@ namespace nxZDiZ {
                             }
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
                                 this.es = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
+                                if ((this.es != u.ahc())) {
+                                    modifiedByError = "";
+                                }
                             }
                             // This check runs even when no mapping entry matched. In that case es
                             // still holds the result of the previous lookup.
@@ -414,6 +420,9 @@ namespace nxZDiZ {
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
                                 this.er = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 createdByUserId = Convert.ToInt32(this.er);
+                                if ((createdByUserId > 0)) {
+                                    createdByError = "";
+                                }
                             }
                             // When no entry matched, no new lookup is made. The ID from any
                             // earlier attempt still decides whether an error is recorded.
@@ -588,6 +597,9 @@ namespace nxZDiZ {
                             if ((string.IsNullOrEmpty(destinationUserName) == false)) {
                                 this.es = this.fq.KsvQaZ().__nd32e3d5cfe2500e731783c59(destinationUserName, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.UserName);
                                 modifiedByUserId = Convert.ToInt32(this.es);
+                                if ((modifiedByUserId > 0)) {
+                                    modifiedByError = "";
+                                }
                             }
                             // When no mapping entry matched, the previous modifiedByUserId decides
                             // whether an error is recorded.
