@@ -99,10 +99,9 @@ namespace nxZDiZ
 					gn.Metadata.ImportFolderCreatedBy = hd.MetadataSettings.ImportFolderCreatedBy;
 					gn.Metadata.FolderCreatedByOptions = hd.MetadataSettings.FolderCreatedByOptions;
 					gn.Metadata.FolderCreatedBy = hd.MetadataSettings.FolderCreatedBy;
-					// The folder modified-by import flag is taken from the file setting
-					// ImportFileModifiedBy, not a folder one, so the folder setting has no effect
-					// on this path.
-					gn.Metadata.ImportFolderModifiedBy = hd.MetadataSettings.ImportFileModifiedBy;
+					// The folder modified-by import flag is taken from the folder setting
+					// ImportFolderModifiedBy.
+					gn.Metadata.ImportFolderModifiedBy = hd.MetadataSettings.ImportFolderModifiedBy;
 					gn.Metadata.FolderModifiedByOptions = hd.MetadataSettings.FolderModifiedByOptions;
 					gn.Metadata.FolderModifiedBy = hd.MetadataSettings.FolderModifiedBy;
 					mq(e);
