@@ -987,9 +987,9 @@ namespace nxZDiZ {
                                 if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
                                     this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldName);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
                                     this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldName);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.ain(), contentTypeName);
@@ -1007,9 +1007,9 @@ namespace nxZDiZ {
                                 if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
                                     this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldName);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
                                     this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldName);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.aio(), contentTypeName);
