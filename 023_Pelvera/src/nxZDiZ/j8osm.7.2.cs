@@ -58,7 +58,7 @@ namespace nxZDiZ
                     }
                     if (itemToUpdate != null)
                     {
-                        if (!this.stopProgress)
+                        if (this.stopProgress)
                         {
                             break;
                         }
