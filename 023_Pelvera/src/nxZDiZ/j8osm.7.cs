@@ -599,9 +599,8 @@ namespace nxZDiZ
 					this.itg8QZ = this.iy(true, this.gp);
 				}
 				// Because && binds tighter than ||, this branch is taken when iy returned nothing,
-				// or when the list's version family is RealTime and cz is set. Inside, cz is
-				// dereferenced when itg8QZ is non-empty; when itg8QZ is empty on entry, cz may be
-				// null.
+				// or when the list's version family is RealTime and cz is set. When itg8QZ is
+				// empty on entry, cz may be null.
 				if (this.itg8QZ == "" || item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.RealTime && this.cz != null)
 				{
 					switch (this.gl.Metadata.FileContentApprovalStatus)
@@ -614,7 +613,7 @@ namespace nxZDiZ
 					case ContentApprovalStatusOptions.FromColumnInTheSubsiteFile:
 						if (rows != null && rows.Length != 0)
 						{
-							if (this.ooBIY.Columns.Contains(this.gl.Metadata.FileContentApprovalStatusColumnName))
+							if (rows[0].Table.Columns.Contains(this.gl.Metadata.FileContentApprovalStatusColumnName))
 							{
 								// The status is taken from the named column of the metadata row.
 								// If that column is missing, a message naming the column is built
@@ -651,7 +650,7 @@ namespace nxZDiZ
 						case ApproverCommentOptions.FromColumnInTheSubsiteFile:
 							if (rows != null && rows.Length != 0)
 							{
-								if (this.ooBIY.Columns.Contains(this.gl.Metadata.FileContentApprovalStatusComment))
+								if (rows[0].Table.Columns.Contains(this.gl.Metadata.FileContentApprovalStatusComment))
 								{
 									this.ep = rows[0][this.gl.Metadata.FileContentApprovalStatusComment].ToString();
 								}
@@ -663,10 +662,10 @@ namespace nxZDiZ
 						}
 					}
 					// A non-empty itg8QZ here means the requested status could not be used. An
-					// alternate status other than the aje value is tried next; if no alternate is
-					// configured, a fixed message is chosen based on gp. In both cases dj marks
-					// the result as a final message.
-					if (!string.IsNullOrEmpty(this.itg8QZ))
+					// alternate status other than the aje value is tried next when cz is set; if no
+					// alternate is configured, a fixed message is chosen based on gp. In both cases
+					// dj marks the result as a final message.
+					if (!string.IsNullOrEmpty(this.itg8QZ) && this.cz != null)
 					{
 						if (!string.Equals(this.cz.MetadataSettings.AlternateFileContentApprovalStatus, a.y.aje(), StringComparison.InvariantCultureIgnoreCase))
 						{
