@@ -522,13 +522,14 @@ namespace nxZDiZ
                     // throws.
                     functionRow = Eq3w6.Rows.Find(index);
                     GX4LWZ = functionRow[u.ach()].ToString();
+                    IivfM = "";
 
 
 
 
                     // Rows whose function name equals u.acc() (any case) are not evaluated. They
-                    // are still recorded below with whatever IivfM already holds, because IivfM is
-                    // a field and not a local.
+                    // are still recorded below with an empty value, because IivfM is cleared at
+                    // the start of each row.
                     if (!string.Equals(GX4LWZ, u.acc(), System.StringComparison.InvariantCultureIgnoreCase))
                     {
                         if (fi.Contains(GX4LWZ))
@@ -1004,14 +1005,20 @@ namespace nxZDiZ
                 string secondValue = functionRow[u.abq()].ToString();
                 string dateFormat = fl.Lookup.DateFormat;
 
-                // Both fields are parsed as dates before the column check, so they must already be
-                // parseable dates.
-                firstDate = DateTime.Parse(firstValue, CultureInfo.InvariantCulture);
-                secondDate = DateTime.Parse(secondValue, CultureInfo.InvariantCulture);
+                // A field without a column reference is parsed as a date here. Column references
+                // are read and parsed below.
+                if (!firstValue.Contains(u.abo()))
+                {
+                    firstDate = DateTime.Parse(firstValue, CultureInfo.InvariantCulture);
+                }
+                if (!secondValue.Contains(u.abo()))
+                {
+                    secondDate = DateTime.Parse(secondValue, CultureInfo.InvariantCulture);
+                }
 
                 if (firstValue != null && firstValue.Contains(u.abo()))
                 {
-                    secondValue = GetLookupValue(firstValue.Substring(0, firstValue.LastIndexOf('.')), u.abp(), sourceRow);
+                    firstValue = GetLookupValue(firstValue.Substring(0, firstValue.LastIndexOf('.')), u.abp(), sourceRow);
 
                     if (string.Equals(dateFormat, u.abx(), System.StringComparison.InvariantCultureIgnoreCase))
                     {
@@ -1027,7 +1034,7 @@ namespace nxZDiZ
 
                 if (secondValue != null && secondValue.Contains(u.abo()))
                 {
-                    secondValue = GetLookupValue(firstValue.Substring(0, secondValue.LastIndexOf('.')), u.abp(), sourceRow);
+                    secondValue = GetLookupValue(secondValue.Substring(0, secondValue.LastIndexOf('.')), u.abp(), sourceRow);
 
                     if (string.Equals(dateFormat, u.abx(), System.StringComparison.InvariantCultureIgnoreCase))
                     {
