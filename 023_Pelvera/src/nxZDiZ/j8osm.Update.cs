@@ -882,7 +882,7 @@ namespace nxZDiZ
 							// as they were.
 							if (rows != null && rows.Length != 0)
 							{
-								if (ooBIY.Columns.Contains(gn.Metadata.FileContentApprovalStatusColumnName))
+								if ((ooBIY ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusColumnName))
 								{
 									itg8QZ = mv(rows[0][gn.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
 								}
@@ -916,7 +916,7 @@ namespace nxZDiZ
 							case Pelvera.DocKIT.Controls.MetadataApproverCommentOptions.ColumnName:
 								if (rows != null && rows.Length != 0)
 								{
-									if (ooBIY.Columns.Contains(gn.Metadata.FileContentApprovalStatusComment))
+									if ((ooBIY ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusComment))
 									{
 										iv = rows[0][gn.Metadata.FileContentApprovalStatusComment].ToString();
 									}
@@ -931,8 +931,8 @@ namespace nxZDiZ
 					}
 
 					// Non-empty text here means no usable status yet. The alternate status is
-					// tried next, unless it equals adz.
-					if (string.IsNullOrEmpty(itg8QZ) == false)
+					// tried next when hd is set, unless it equals adz.
+					if (string.IsNullOrEmpty(itg8QZ) == false && hd != null)
 					{
 						if (!string.Equals(hd.MetadataSettings.AlternateFileContentApprovalStatus, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 						{
