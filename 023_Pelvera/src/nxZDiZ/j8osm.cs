@@ -65,18 +65,21 @@ namespace nxZDiZ
 
                     // Rule parsing has its own try block, so a bad rule is logged under its own
                     // message while the table built above is kept.
+                    bool fzUpdate = true;
                     try
                     {
                         if (gn.metadataRules != null && gn.metadataRules.Count > 0)
                         {
                             // kl runs before km. Both reset fz, so when both rule lists are
-                            // present, fz ends up holding the result from the delete rules.
+                            // present, the update result is kept and combined with the delete one.
                             kl(gn.metadataRules);
+                            fzUpdate = fz;
                         }
 
                         if (gn.deleteRules != null && gn.deleteRules.Count > 0)
                         {
                             km(gn.deleteRules);
+                            fz = fz && fzUpdate;
                         }
                     }
                     catch (Exception er)
@@ -378,15 +381,15 @@ namespace nxZDiZ
                                                     b.y.amh();
                                             break;
                                         }
-                                        // Any operator not handled above ends up here. A value
-                                        // that parses as a date is written in the afs format with
-                                        // its own delimiters. Otherwise number types (asl and asm)
+                                        // Any operator not handled above ends up here. On a date
+                                        // column, a value that parses as a date is written in the
+                                        // afs format with its own delimiters. Otherwise number types (asl and asm)
                                         // are written unquoted and every other type is quoted.
                                         DateTime result;
                                         // The date is read in the invariant culture and treated as
                                         // UTC, so the text in the filter does not depend on the
                                         // machine's locale.
-                                        if (DateTime.TryParse(sr_temp.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out result))
+                                        if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc() && DateTime.TryParse(sr_temp.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out result))
                                         {
                                             rule.InternalRule += sr_temp.Relation + b.y.adk() + sr_temp.InternalName + b.y.atq() +
                                                     sr_temp.Operator + b.y.atz() + result.ToString(b.y.afs()) + b.y.Ў();
