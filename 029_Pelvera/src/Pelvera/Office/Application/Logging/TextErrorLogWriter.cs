@@ -23,6 +23,7 @@ namespace Pelvera.Office.Application.Logging
 
         private ArrayList _logHeaders;
         private Semaphore _logGateWay;
+        private bool _gatewayHeld;
 
         private FileStream errorStream;
         private StreamWriter errorStreamWriter;
@@ -344,8 +345,9 @@ namespace Pelvera.Office.Application.Logging
                 try
                 {
                     // A failed release is ignored so that the handle below is still closed.
-                    if (_enableSignaling && _logGateWay != null)
+                    if (_gatewayHeld && _logGateWay != null)
                     {
+                        _gatewayHeld = false;
                         _logGateWay.Release();
                     }
                 }
@@ -380,7 +382,7 @@ namespace Pelvera.Office.Application.Logging
                     // With signaling on, this blocks until the holder of the named semaphore
                     // releases it. The count is 1, so only one process at a time holds it. A
                     // failed wait is ignored and the write goes ahead without the guard.
-                    _logGateWay.WaitOne();
+                    _gatewayHeld = _logGateWay.WaitOne();
                 }
             }
             catch (Exception ex)
@@ -449,10 +451,11 @@ namespace Pelvera.Office.Application.Logging
             }
             try
             {
-                if (_enableSignaling && _logGateWay != null)
+                if (_gatewayHeld && _logGateWay != null)
                 {
                     // Pairs with the WaitOne in OpenStreamWriter. Release errors are ignored so
                     // that closing never throws from here.
+                    _gatewayHeld = false;
                     _logGateWay.Release();
                 }
             }
