@@ -204,7 +204,7 @@ namespace Pelvera.SandBox.SWebPart
                                 }
                                 else
                                 {
-                                    metadataDetails.doesUpdateModified = true;
+                                    metadataDetails.doesUpdateDiscussion = true;
                                     metadataDetails.DiscussionLastUpdated = DateTime.Parse(customRequests[11]);
                                 }
 
@@ -263,11 +263,16 @@ namespace Pelvera.SandBox.SWebPart
 
             if (!string.IsNullOrEmpty(lblStatus.Text) && sPWeb != null)
             {
-                SPList ErrorLog = string.Equals(sPWeb.ServerRelativeUrl, "/", StringComparison.InvariantCultureIgnoreCase) ? sPWeb.GetList("/Lists/XPlicaSolution") : sPWeb.GetList(sPWeb.ServerRelativeUrl + "/Lists/XPlicaSolution");
+                SPList ErrorLog = null;
+                try
+                {
+                    ErrorLog = string.Equals(sPWeb.ServerRelativeUrl, "/", StringComparison.InvariantCultureIgnoreCase) ? sPWeb.GetList("/Lists/XPlicaSolution") : sPWeb.GetList(sPWeb.ServerRelativeUrl + "/Lists/XPlicaSolution");
+                }
+                catch (FileNotFoundException) { }
                 if (ErrorLog == null)
                 {
                     Guid temp = sPWeb.Lists.Add("XPlicaSolution", "List to maintain errors during update operation", SPListTemplateType.GenericList);
-                    ErrorLog = SPContext.Current.Web.Lists[temp];
+                    ErrorLog = sPWeb.Lists[temp];
                     ErrorLog.Hidden = true;
                     ErrorLog.Update();
                 }
