@@ -50,9 +50,9 @@ namespace App.Serialization
                     }
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                return ex.Message;
+                throw;
             }
             throw new ApplicationException("No share found");
         }
