@@ -28,9 +28,10 @@ namespace App.Serialization
             }
             catch (Exception ex)
             {
-                // Failures are logged and swallowed, so callers get no signal that the file was
+                // Failures are logged and rethrown, so callers learn that the file was
                 // not written.
                 LogManager.GetInstance().WriteToLog("XmlSerializationManager", "Serialize", FilePath, ex.Message);
+                throw;
             }
             finally
             {
