@@ -39,7 +39,7 @@ namespace App.Views
             {
                 try
                 {
-                    metadataTable = ExcelImporter.__na6ef1e51e6f1236497c60285(file, password, 1, 1, ref errorMessage); ExcelImporter.__nca44371d43233502944d7ab6(file, password, ref errorMessage);
+                    metadataTable = ExcelImporter.__na6ef1e51e6f1236497c60285(file, password, 1, 1, ref errorMessage); if (string.IsNullOrEmpty(errorMessage)) ExcelImporter.__nca44371d43233502944d7ab6(file, password, ref errorMessage);
                 }
                 catch (Exception ex) { error = true; errorMessage = ex.Message; }
             }
@@ -48,9 +48,16 @@ namespace App.Views
                 try
                 {
                     ProductSettings _fi = new ProductSettings(); string _delimiter = _fi.JetTextDelimiter;
-                    metadataTable = SpreadsheetReader.XufqjZ(file, _delimiter, 1, 1, ref errorMessage); SpreadsheetReader.__n8810e84ff28171d30e6db192(file, ref errorMessage);
+                    metadataTable = SpreadsheetReader.XufqjZ(file, _delimiter, 1, 1, ref errorMessage); if (string.IsNullOrEmpty(errorMessage)) SpreadsheetReader.__n8810e84ff28171d30e6db192(file, ref errorMessage);
                 }
                 catch (Exception ex) { error = true; errorMessage = ex.Message; }
+            }
+
+            if (!error && (metadataTable == null || !string.IsNullOrEmpty(errorMessage)))
+            {
+                error = true;
+                if (string.IsNullOrEmpty(errorMessage))
+                    errorMessage = "Unable to read the metadata file.";
             }
 
             if (!error && metadataTable != null)
