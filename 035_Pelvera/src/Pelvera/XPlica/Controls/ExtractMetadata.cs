@@ -46,7 +46,8 @@ namespace Pelvera.XPlica.Controls
                         m_ExtractedMetadataTable = Pelvera.Windows.Application.Data.OpenXmlManager.GetExtractedMetadataTable(MetadataFile, SheetName, 1, 1, ref message);
                         // The returned count is discarded. This call only gives the reader a
                         // chance to throw or set the message.
-                        Pelvera.Windows.Application.Data.OpenXmlManager.GetRowCount(MetadataFile, SheetName, ref message);
+                        if (string.IsNullOrEmpty(message))
+                            Pelvera.Windows.Application.Data.OpenXmlManager.GetRowCount(MetadataFile, SheetName, ref message);
                     }
                     catch (Exception ex1)
                     {
@@ -64,13 +65,18 @@ namespace Pelvera.XPlica.Controls
                         // file using a different separator can parse into a single column and fail
                         // the checks below.
                         m_ExtractedMetadataTable = Pelvera.Windows.Application.Data.TextReader.GetCSVMetadataTable(MetadataFile, m_Delimiter, 1, 1, ref message);
-                        Pelvera.Windows.Application.Data.TextReader.GetFileLinesCount(MetadataFile, ref message);
+                        if (string.IsNullOrEmpty(message))
+                            Pelvera.Windows.Application.Data.TextReader.GetFileLinesCount(MetadataFile, ref message);
                     }
                     catch (Exception ex1)
                     {
                         ex = true;
                         message = ex1.Message;
                     }
+                }
+                if (!ex && !string.IsNullOrEmpty(message))
+                {
+                    ex = true;
                 }
                 if ((!ex && m_ExtractedMetadataTable != null))
                 {
