@@ -216,11 +216,13 @@ namespace Pelvera.XPlica
             nestedReltion.Nested = true;
 
             m_DefaultReferenceMappingProfilesDataset.Relations.Add(nestedReltion);
-            // The O365 file is read without an existence check, so a missing file throws from the
-            // constructor.
+            // The O365 file is read only when it exists, as with the standard file.
             if (isO365Template)
             {
-                m_DefaultReferenceMappingProfilesDataset.ReadXml(TaskManagerBase.ConfigFolderPath + "\\" + "O365ReferenceColumnMapping.XML");
+                if (File.Exists(TaskManagerBase.ConfigFolderPath + "\\" + "O365ReferenceColumnMapping.XML"))
+                {
+                    m_DefaultReferenceMappingProfilesDataset.ReadXml(TaskManagerBase.ConfigFolderPath + "\\" + "O365ReferenceColumnMapping.XML");
+                }
                 // The built-in profile is removed and rebuilt on every load so stored copies are
                 // replaced by the current defaults, then saved back.
                 Delete("Dockit Default");
