@@ -17,6 +17,8 @@ namespace Pelvera.XPlica
         /// </summary>
         public MappedListTemplates Templates = new MappedListTemplates();
 
+        private bool? loadedIsO365Template;
+
         public ListTemplateOptionsManager()
             : base("")
         {
@@ -38,15 +40,19 @@ namespace Pelvera.XPlica
                 manager = XmlSerializationManager<ListTemplateOptionsManager>.Deserialize(GetListCreationOptionsSettingsFile(templateName, isO365Template));
             else
                 manager = new ListTemplateOptionsManager(templateName);
+            if (manager != null)
+                manager.loadedIsO365Template = isO365Template;
             return manager;
         }
 
         /// <summary>
-        /// Writes to the folder selected by the current TaskManagerBase.IsO365Template, which the
-        /// last static getter may have changed.
+        /// Writes to the folder of the kind given to CreateInstance; otherwise to the folder selected
+        /// by the current TaskManagerBase.IsO365Template, which the last static getter may have changed.
         /// </summary>
         public void Save()
         {
+            if (loadedIsO365Template.HasValue)
+                TaskManagerBase.IsO365Template = loadedIsO365Template.Value;
             XmlSerializationManager<ListTemplateOptionsManager>.Serialize(this, ListCreationOptionsSettingsFile);
         }
 
