@@ -568,8 +568,8 @@ namespace Pelvera.XPlica
 
         public static string GetTaskHistoryFile(string taskName)
         {
-            // The task name and "TaskHistory.XML" are joined with no separator between them.
-            return Path.Combine(TaskManagerBase.TaskHistoryFolderPath, taskName) + "TaskHistory.XML";
+            // The history file sits in a folder named after the task.
+            return Path.Combine(TaskManagerBase.TaskHistoryFolderPath, taskName) + "\\TaskHistory.XML";
         }
 
         /// <summary>
