@@ -72,16 +72,16 @@ namespace Pelvera.XPlica
 
                     var fullPath = parentDirInfo.FullName;
 
-                    // The recursive result is used as-is, so if a deeper call returns an exception
-                    // message, that text becomes the prefix of the returned path.
+                    // The recursive result is used as-is; a failure in a deeper call propagates as
+                    // an exception.
                     foundUNCPath = string.Format(@"{0}\{1}", ConvertLocalFolderPathToIPBasedUNCPath(fullPath), lastPath);
 
                     return foundUNCPath;
                 }
             }
-            catch (Exception p_exception)
+            catch (Exception)
             {
-                return p_exception.Message;
+                throw;
             }
 
             // Reached only for a root folder that has no share, because a root has no parent to
@@ -104,14 +104,19 @@ namespace Pelvera.XPlica
             try
             {
 
-                // An existing file is truncated so that a shorter new document leaves no trailing
-                // bytes from the old one.
-                serializationStream = new FileStream(absoluteFilePath, File.Exists(absoluteFilePath) ? FileMode.Truncate : FileMode.CreateNew);
+                // The document is written to a temporary file first and then swapped in, so a
+                // failed save leaves the existing file intact.
+                var tempFilePath = absoluteFilePath + ".tmp";
+                serializationStream = new FileStream(tempFilePath, FileMode.Create);
                 System.Xml.Serialization.XmlSerializer serializer = new System.Xml.Serialization.XmlSerializer(typeof(T));
                 serializer.Serialize(serializationStream, serializableObject);
 
                 serializationStream.Flush();
                 serializationStream.Close();
+                if (File.Exists(absoluteFilePath))
+                    File.Replace(tempFilePath, absoluteFilePath, null);
+                else
+                    File.Move(tempFilePath, absoluteFilePath);
             }
             catch (Exception p_exception)
             {
