@@ -191,9 +191,9 @@ namespace Pelvera.XPlica
                 try
                 {
                     // This reads the creation time of the Details.XML file itself, not of the task
-                    // folder. It always uses the default tasks folder and ignores a custom
-                    // TaskSettingsPath. If the read fails, "Nil" is returned.
-                    DateTime TaskFolderDateTime = Directory.GetCreationTime(TaskBase.GetTaskSettingsFile(m_TaskName));
+                    // folder. It follows a custom TaskSettingsPath when one is set. If the read
+                    // fails, "Nil" is returned.
+                    DateTime TaskFolderDateTime = Directory.GetCreationTime(TaskSettingsFile);
                     return TaskFolderDateTime.ToString();
                 }
                 catch (Exception ex)
@@ -214,9 +214,8 @@ namespace Pelvera.XPlica
             {
                 try
                 {
-                    // The same file lookup as CreatedOn, using the write time. A task stored under
-                    // a custom settings path reports the value for the default location.
-                    DateTime TaskFolderDateTime = Directory.GetLastWriteTime(TaskBase.GetTaskSettingsFile(m_TaskName));
+                    // The same file lookup as CreatedOn, using the write time.
+                    DateTime TaskFolderDateTime = Directory.GetLastWriteTime(TaskSettingsFile);
                     return TaskFolderDateTime.ToString();
                 }
                 catch (Exception ex)
@@ -712,8 +711,8 @@ namespace Pelvera.XPlica
                     _taskDetailsTable.Rows.Add(row);
                     _taskDetailsTable.AcceptChanges();
                 }
-                // Save always returns true. Errors are only logged, so callers cannot detect a
-                // failed write from the result.
+                // Save returns false when an error is logged, so callers can detect a failed
+                // write from the result.
                 m_Dataset.AcceptChanges();
                 if (!Directory.Exists(TaskSettingsFolderPath))
                     Directory.CreateDirectory(TaskSettingsFolderPath);
@@ -731,6 +730,7 @@ namespace Pelvera.XPlica
                 catch (Exception ex1)
                 {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskBase", "Save", ex1.Message);
+                    return false;
                 }
                 finally
                 {
@@ -745,6 +745,7 @@ namespace Pelvera.XPlica
             catch (Exception e)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskBase", "Save", e.Message);
+                return false;
             }
             return true;
         }
@@ -764,10 +765,10 @@ namespace Pelvera.XPlica
                 {
                     m_TaskType = row["TaskType"].ToString();
                     _source = row["SourceTaskName"].ToString();
-                    // Boolean.Parse throws on an empty or DBNull value, for example in an older
-                    // file that lacks the attribute, while the fields below tolerate missing
+                    // An empty or DBNull value, for example in an older file that lacks the
+                    // attribute, yields false, and the fields below also tolerate missing
                     // values.
-                    _createdThroughReimportFeature = Boolean.Parse(row["CreatedThroughReimportFeature"].ToString());
+                    Boolean.TryParse(row["CreatedThroughReimportFeature"].ToString(), out _createdThroughReimportFeature);
                     // A missing attribute comes back as DBNull, and ToString gives an empty
                     // string, so these fall back to "". The null test alone never triggers for a
                     // column that exists.
