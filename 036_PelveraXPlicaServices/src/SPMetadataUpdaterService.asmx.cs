@@ -4000,7 +4000,7 @@ namespace Pelvera.XPlica.Services
 							if (targetWeb.AvailableContentTypes[parentName] !=  null)
 							{
 								exceptionCollection.Add(ServiceConstantsAdapter.IfCondition2());
-								targetWebContentType = new SPContentType(targetWeb.ContentTypes[parentName], targetWeb.ContentTypes, detail.Name);
+								targetWebContentType = new SPContentType(targetWeb.AvailableContentTypes[parentName], targetWeb.ContentTypes, detail.Name);
 								exceptionCollection.Add(ServiceConstantsAdapter.ContentTypeInitialized());
 								targetWebContentType.Group = detail.Group;
 								targetWebContentType.Description = detail.Description;
@@ -4238,7 +4238,8 @@ namespace Pelvera.XPlica.Services
 			{
 				errorMessage = ServiceConstantsAdapter.siteLocationExceptionMessage() + ex.Message + ServiceConstantsAdapter.lineBreak();
 			}
-			rootFolderUrl = targetWeb.Url + ServiceConstantsAdapter.ForwardSlash() + targetList.RootFolder.Url;
+			if (targetList != null)
+				rootFolderUrl = targetWeb.Url + ServiceConstantsAdapter.ForwardSlash() + targetList.RootFolder.Url;
 			return rootFolderUrl;
 		}
 		#endregion
