@@ -80,6 +80,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             // region did not run or had no web parts, it stays
                                             // null from the dispose at the top, and link
                                             // replacement is skipped later.
+                                            if (_x64updater != null)
+                                                _x64updater.Dispose();
                                             _x64updater = new SPMetadataRemoteUpdater(webpart.TargetWeb.GetWebUrl(), webpart.TargetWeb.GetSPVersion(), webpart.TargetWeb.RequestManager, webpart.TargetWeb.GetStsGroupName());
 
                                             // Form pages are skipped here because they are handled
