@@ -273,11 +273,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                                             isMajorVersion = false;
                                         }
                                     }
-                                    // A document set version is captured only while
+                                    // A document set version is captured only with an updater and while
                                     // _lastCapturedFolder is empty. It is set just below and never
                                     // cleared in this method, so after the first folder in a run,
                                     // no later folder takes this capture.
-                                    if (contentApproval && String.IsNullOrEmpty(this._lastCapturedFolder))
+                                    if (contentApproval && this._x64updater != null && String.IsNullOrEmpty(this._lastCapturedFolder))
                                     {
                                         this._x64updater.CaptureDocumentSetVersion(targetFolder.ParentList, targetFolder.ParentList.ID, targetFolder.RelativeUrl, isMajorVersion, string.Empty, ref errorDescription);
                                     }
@@ -1069,6 +1069,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                         // After a successful overwrite delete, the folder is no longer treated as
                         // existing, so it is created again.
+                        folder.ResetStatus();
                         this._actionStatusIndex = 3;
                         this._isFileAlreadyExist = false;
                         this._actionResult = 3;
