@@ -581,7 +581,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
                 }
                 // When no name matched, the field's display name and any mapped destination names
-                // are each looked up by title. Every one found adds to the counter.
+                // are each looked up by title. The first one found adds to the counter.
                 if (isColumnExists)
                 {
                     List<String> sourceColumn = new List<String>();
@@ -615,6 +615,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         if (this._destinationList.Fields.GetByTitle(columnName) != null)
                         {
                             columnCounter += 1;
+                            break;
                         }
                     }
                 }
