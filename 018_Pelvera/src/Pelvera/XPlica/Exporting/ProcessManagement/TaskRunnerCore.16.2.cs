@@ -317,11 +317,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             }
                         }
                     }
-                    // The discussion last-updated flag is added to the date flags even when
-                    // neither created nor modified date is imported. In that case
-                    // UpdateSystemDates is not set in UpdateType.
+                    // The discussion last-updated flag is added to the date flags and also sets
+                    // UpdateSystemDates, so it is applied even when it is the only date requested.
                     if (this.migrationSettings.Metadata.ImportDiscussionBoardLastUpdatedDate)
                     {
+                        metadataUpdateDetails.UpdateType |= XPlicaListManagement12.SPMetadataUpdateType.UpdateSystemDates;
                         metadataUpdateDetails.SystemDateUpdateType |= XPlicaListManagement12.SPSystemDateUpdateType.DiscussionLastUpdated;
                         if (this.discussionLastUpdatedDateUtc.CompareTo(DateTime.MinValue) == 0)
                         {
