@@ -590,11 +590,11 @@ namespace App.Migration
 							}
 						}
 					}
-					// The discussion date is added to SystemDateUpdateType without setting
-					// UpdateSystemDates in UpdateType; it is sent only if another flag makes
-					// UpdateType non-empty.
+					// The discussion date is added to SystemDateUpdateType and also sets
+					// UpdateSystemDates, so it is sent even when it is the only date requested.
 					if (ColumnMappingTemplate.MetadataSettings.ImportDiscussionBoardLastUpdatedDate)
 					{
+						details.UpdateType |= SPMetadataUpdateType.UpdateSystemDates;
 						details.SystemDateUpdateType |= SPSystemDateUpdateType.DiscussionLastUpdated;
 						if (discussionLastUpdatedUtc.CompareTo(DateTime.MinValue) == 0)
 						{
