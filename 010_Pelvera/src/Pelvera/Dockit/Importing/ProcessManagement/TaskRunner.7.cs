@@ -388,7 +388,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             }
             catch (SoapException fex)
             {
-                _errorMessage = fex.Detail.InnerText;
+                _errorMessage = fex.Detail != null ? fex.Detail.InnerText : fex.Message;
                 _undoCheckOutResult = false;
             }
             catch (Exception ex)
