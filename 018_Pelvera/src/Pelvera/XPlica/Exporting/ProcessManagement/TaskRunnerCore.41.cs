@@ -38,6 +38,21 @@ public partial class TaskRunnerCore : TaskRunnerBase, ITaskRunner
                         // not usable until ExecuteQuery returns.
                         clientContext.Load(item);
                         clientContext.ExecuteQuery();
+                        if (_columnMappingSettings.MetadataSettings.ImportFileCreatedDate)
+                        {
+                            if (_fileTimeCreatedUtc.CompareTo(DateTime.MinValue) == 0)
+                            {
+                                if (_fileTimeCreated.CompareTo(DateTime.MinValue) > 0)
+                                {
+                                    item[SPConstants.Created] = _fileTimeCreated;
+                                }
+                            }
+                            else
+                            {
+                                item[SPConstants.Created] = _fileTimeCreatedUtc;
+                            }
+                        }
+
                         if (_columnMappingSettings.MetadataSettings.ImportFileModifiedDate)
                         {
                             // MinValue means no UTC time was captured. The local time is used only
