@@ -81,9 +81,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         _taskSettings.FileOptions.Option = FileOptions.ExistingFileSettingsOptions.Overwrite;
                     }
 
-                    // DateTime.ToString() follows the current culture, so the text placed in the
-                    // query depends on the machine's regional settings.
-                    _itemLastQualifiedQueryString = Constants.ModifiedOnCondition + itemFromDate.ToString() + Constants.ModifiedOnEndCondition;
+                    _itemLastQualifiedQueryString = Constants.ModifiedOnCondition + itemFromDate.ToString(Constants.SPQueryDateTimeFormat) + Constants.ModifiedOnEndCondition;
 
                 }
                 else if (_taskSettings.IncrementalMode == IncrementalModes.SinceLastMigration)
@@ -335,7 +333,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         _taskSettings.ItemOptions.Option = ItemOptions.ExistingItemSettingsOptions.Overwrite;
                     }
 
-                    _itemLastQualifiedQueryString = Constants.ModifiedOnCondition + itemFromDate.ToString() + Constants.ModifiedOnEndCondition;
+                    _itemLastQualifiedQueryString = Constants.ModifiedOnCondition + itemFromDate.ToString(Constants.SPQueryDateTimeFormat) + Constants.ModifiedOnEndCondition;
 
                 }
                 else if (_taskSettings.IncrementalMode == IncrementalModes.SinceLastMigration)
