@@ -55,7 +55,7 @@ namespace Migrator.Tests
         }
 
         /// <summary>Whether the folder at the path in the library is exported under the folder rule's condition.</summary>
-        private bool ExportsFolder(string path, string condition, bool migrateIfRuleSatisfied)
+        private bool ExportsFolder(string path, string condition, bool migrateIfRuleSatisfied, bool prepareRun = false)
         {
             SPList list = ListPermissionsTests.ConnectWeb(_sourceUrl).Lists["Docs"];
             TaskRunnerCore runner = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
@@ -64,6 +64,8 @@ namespace Migrator.Tests
             task.FolderRuleSettings.MigrateIfRuleSatisfied = migrateIfRuleSatisfied;
             task.FolderMetadataRules.Add(new MigrationRules { InternalRule = condition });
             typeof(TaskRunnerCore).GetField("_taskSettings", Flags).SetValue(runner, task);
+            if (prepareRun)
+                Assert.True((bool)typeof(TaskRunnerCore).GetMethod("PrepareExportProcess", Flags).Invoke(runner, null));
             typeof(TaskRunnerCore).GetMethod("PrepareMetadataRuleTableStructure", Flags).Invoke(runner, null);
             // The rule table names its columns, and the rules join their conditions, by hidden strings (placeholders here):
             // the depth column is added under the name the rule row writes it by, and the condition is given as joined.
@@ -82,6 +84,14 @@ namespace Migrator.Tests
             Assert.False(ExportsFolder("A", Resource.SOURCEDEPTH + " >= 1", true));
             Assert.True(ExportsFolder("A", Resource.SOURCEDEPTH + " >= 1", false));
             Assert.False(ExportsFolder("A/B", Resource.SOURCEDEPTH + " >= 1", false));
+        }
+
+        // The run's preparation keeps a task's choice to migrate the folders whose rule is not satisfied.
+        [Fact]
+        public void PreparedRunKeepsMigratingTheFoldersWhoseRuleIsNotSatisfied()
+        {
+            Assert.True(ExportsFolder("A", Resource.SOURCEDEPTH + " >= 1", false, true));
+            Assert.False(ExportsFolder("A/B", Resource.SOURCEDEPTH + " >= 1", false, true));
         }
 
         // A condition that can't be evaluated exports nothing, whichever result the task migrates on; the library's root
