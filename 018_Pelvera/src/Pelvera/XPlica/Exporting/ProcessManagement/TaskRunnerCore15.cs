@@ -198,6 +198,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 int numChars = 0;
 
                 string csvSeparator = new ProductSettings().JetTextDelimiter;
+                if (csvSeparator == string.Empty)
+                    csvSeparator = VL.br.xj();
 
 
                 for (int i = 0; i < totalChars; i++)
