@@ -304,6 +304,22 @@ namespace Migrator.Tests
             runner.WriteImportedItems(folder, itemsFile);
         }
 
+        // A run's activity log (TaskRunnerCore.60) gives each row a value under each column of its header.
+        [Fact]
+        public void ActivityLogRowHasAValueForEachHeaderColumn()
+        {
+            string logFolder = folder + Path.DirectorySeparatorChar;
+            TaskRunnerCore runner = new TaskRunnerCore("", "", false, false, false, null, null, SPAuthenticationMode.Default, SPAuthenticationMode.Default, null, null);
+            runner._taskType = br.td();
+            Assert.True(runner.CreateTaskActivityPersistance(logFolder));
+            runner.TrackImportProcess();
+            runner.CloseTaskActivityPersistance();
+
+            string[] lines = File.ReadAllLines(logFolder + "Log\\" + Constants.ActivityLog);
+            char delimiter = Product.JetTextDelimiter[0];
+            Assert.Equal(lines[0].Split(delimiter).Length, lines[1].Split(delimiter).Length);
+        }
+
         // Job 4: the CSV lookup file gives the metadata of each file-system path that is imported.
         [Fact]
         public void MetadataLookupFileGivesTheMetadataOfEachPath()
