@@ -261,7 +261,7 @@ Namespace Pelvera.XPlica.UIManagement.Dialogs
                 ' The writer exists only when the table had rows at load time, so otherwise
                 ' nothing is written.
                 If (Not _retryEntryWriter Is Nothing) Then
-                    _retryEntryWriter.WriteLine("{0}{1}{2}{3}{4}{5}{6}", delimiter, StringFormat.DoubleQuotes(srcPath), _
+                    _retryEntryWriter.WriteLine("{1}{0}{2}{0}{3}{0}{4}{0}{5}{0}{6}", delimiter, StringFormat.DoubleQuotes(srcPath), _
                     StringFormat.DoubleQuotes(desPath), _
                     StringFormat.DoubleQuotes(stragePath), _
                      StringFormat.DoubleQuotes(sourcePort), _
