@@ -246,11 +246,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             ModerationEnabled = list.EnableModeration;
         }
 
-        // True when any one of the three settings matches.
+        // True when all three settings match.
         internal bool Compare(SPListSettings target)
         {
-            return VersioningEnabled == target.VersioningEnabled || MinorVersioningEnabled == target.MinorVersioningEnabled
-                || ModerationEnabled == target.ModerationEnabled;
+            return VersioningEnabled == target.VersioningEnabled && MinorVersioningEnabled == target.MinorVersioningEnabled
+                && ModerationEnabled == target.ModerationEnabled;
         }
     }
 }
