@@ -88,7 +88,8 @@ namespace SheetReading {
 			if(isLoaded) {
 				return true;
 			}
-			return SheetReader.LoadContentTable(this);
+			isLoaded = SheetReader.LoadContentTable(this);
+			return isLoaded;
 		}
 
 		/// <summary>
