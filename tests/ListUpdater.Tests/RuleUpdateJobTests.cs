@@ -26,5 +26,27 @@ namespace ListUpdater.Tests
                 Assert.Equal("Open", UpdateRunnerJobTests.StatusOf(2));
             }
         }
+
+        // An update that acts on items NOT satisfying the rule leaves a satisfied item alone, even where the
+        // delete setting (not this action's) says "act if satisfied".
+        [Fact]
+        public void SatisfiedItemIsNotUpdatedWhenTheUpdateSettingActsIfNotSatisfied()
+        {
+            using (var root = new DataRoot())
+            {
+                UpdateRunnerJobTests.PrepareTask(root, "CSV_ID,Title,Status\r\n1,Alpha,Archived\r\n2,Beta,Archived\r\n", t =>
+                {
+                    t.UpdateRuleSettings.ApplyImportCondition = true;
+                    t.UpdateRuleSettings.ImportIfRuleSatisfied = false;
+                    t.DeleteRuleSettings.ImportIfRuleSatisfied = true;
+                    t.metadataRules.Add(new UpdateRules("Title is Alpha", "[TitleFormula] = 'Alpha'"));
+                });
+
+                Assert.Equal(RunTaskResult.Success, UpdateRunnerJobTests.Run(root));
+
+                Assert.Equal("Open", UpdateRunnerJobTests.StatusOf(1));
+                Assert.Equal("Archived", UpdateRunnerJobTests.StatusOf(2));
+            }
+        }
     }
 }
