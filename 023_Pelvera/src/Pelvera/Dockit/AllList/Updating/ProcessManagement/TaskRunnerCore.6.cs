@@ -530,11 +530,17 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             catch (SoapException soapEx)
             {
                 // For file protocol URLs, the SOAP detail text is used as a format string and the
-                // URL is inserted into it.
+                // URL is inserted into it; a text that is no valid format string is kept as it is.
                 connectErrorMessage = soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message;
                 if (url.StartsWith(Constants.FileProtocol, StringComparison.InvariantCultureIgnoreCase))
                 {
-                    connectErrorMessage = string.Format(connectErrorMessage, url);
+                    try
+                    {
+                        connectErrorMessage = string.Format(connectErrorMessage, url);
+                    }
+                    catch (FormatException)
+                    {
+                    }
                 }
 
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(Constants.Exception, Constants.ConnectionStatus, new object[3] { url, connectErrorMessage, soapEx.Message });
