@@ -842,7 +842,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             catch (SoapException ex)
             {
                 // SOAP faults carry their message in the detail element, not in Message.
-                message = ex.Detail.InnerText;
+                message = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 result = false;
             }
             catch (Exception ex)
