@@ -731,7 +731,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             {
                 // The SOAP fault detail carries the server's message, which is more specific than
                 // the exception text.
-                exceptionMessage = soapEx.Detail.InnerText;
+                exceptionMessage = soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message;
                 actionSuccess = false;
             }
             catch (Exception Ex)
