@@ -536,7 +536,7 @@ namespace Pelvera.DocKIT.AllList.Updating
             }
             catch (SoapException ex)
             {
-                exceptionMessage = ex.Detail.InnerText;
+                exceptionMessage = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 returnValue = false;
             }
             catch (System.Exception ex)
