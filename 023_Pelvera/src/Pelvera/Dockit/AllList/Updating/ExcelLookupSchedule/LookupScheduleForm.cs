@@ -809,7 +809,7 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
             catch (System.Web.Services.Protocols.SoapException ex)
             {
                 // SOAP faults carry their text in Detail, so that text is used instead of Message.
-                strErrorMessage = ex.Detail.InnerText;
+                strErrorMessage = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 isExist = false;
             }
             catch (System.Exception ex)
