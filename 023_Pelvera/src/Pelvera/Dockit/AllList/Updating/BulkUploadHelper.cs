@@ -684,7 +684,7 @@ namespace Pelvera.DocKIT.AllList.Updating
             catch (System.Web.Services.Protocols.SoapException soapExecption)
             {
                 // A SOAP fault carries the server's reason in Detail, not in Message.
-                strError = soapExecption.Detail.InnerText;
+                strError = soapExecption.Detail != null ? soapExecption.Detail.InnerText : soapExecption.Message;
                 bIsDeleted = false;
             }
             catch (Exception ex)
@@ -739,7 +739,7 @@ namespace Pelvera.DocKIT.AllList.Updating
             }
             catch (System.Web.Services.Protocols.SoapException soapExecption)
             {
-                strError = soapExecption.Detail.InnerText;
+                strError = soapExecption.Detail != null ? soapExecption.Detail.InnerText : soapExecption.Message;
                 bIsDeleted = false;
             }
             catch (Exception ex)
@@ -791,7 +791,7 @@ namespace Pelvera.DocKIT.AllList.Updating
             }
             catch (System.Web.Services.Protocols.SoapException soapExecption)
             {
-                strError = soapExecption.Detail.InnerText;
+                strError = soapExecption.Detail != null ? soapExecption.Detail.InnerText : soapExecption.Message;
                 bIsDeleted = false;
             }
             catch (Exception ex)
