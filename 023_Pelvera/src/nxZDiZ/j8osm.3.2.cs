@@ -686,7 +686,7 @@ namespace nxZDiZ
             {
                 // For a SOAP fault, the server's detail text is kept because it is more
                 // informative than the exception message.
-                errorDetail = ex.Detail.InnerText;
+                errorDetail = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 succeeded = false;
             }
             catch (System.Exception ex2)
