@@ -750,7 +750,7 @@ namespace nxZDiZ
             }
             catch (System.Web.Services.Protocols.SoapException soapEx)
             {
-                _strErrMsg = soapEx.Detail.InnerText;
+                _strErrMsg = soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message;
                 boolVal = false;
             }
             catch (Exception ex)
