@@ -546,7 +546,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     result = this.ValidateMetadataRule(out errMessage);
                     if ((result == TaskRunnerCore.MetadataRuleValidationResult.Satisfied))
                     {
-                        if ((this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied || this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied))
+                        if ((((this._taskType == i.к()) && (this._action == ItemActionOptions.Delete)) ? this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied))
                         {
                             this._doesRuleAllowToImport = true;
                         }
