@@ -722,9 +722,9 @@ namespace Pelvera.DocKIT.AllList.Updating
                     ruleValidationResult = ValidateMetadataRule(out messageText);
                     if (ruleValidationResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        // Either setting enables the item when the rule is satisfied, whatever the
-                        // action is.
-                        if (itemInfo.UpdateRuleSettings.ImportIfRuleSatisfied || itemInfo.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        // The setting that matches the action, as in the not-satisfied branch,
+                        // decides whether a satisfied rule enables the item.
+                        if ((taskType == Constants.TaskTypeUpdate && actionOption == ItemActionOptions.Delete) ? itemInfo.DeleteRuleSettings.ImportIfRuleSatisfied : itemInfo.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             currentItemCanBeUpdated = true;
                         }
