@@ -124,11 +124,11 @@ namespace Pelvera.DocKIT.AllList.Updating
                 if (this.MetaDataRuleProcessRequired)
                 {
                     returnValue = ValidateMetaDataRulesWithListItem(out importIssueLog);
-                    // A satisfied rule lets the item through only when either the update or the
-                    // delete settings import on a satisfied rule.
+                    // A satisfied rule lets the item through only when the settings that govern
+                    // the action, as on a no-match, import on a satisfied rule.
                     if (returnValue == MetadataRuleValidationResult.Satisfied)
                     {
-                        if (this.MetaDataRuleSettings.UpdateRuleSettings.ImportIfRuleSatisfied || this.MetaDataRuleSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        if ((this.RequestInformation.Query == ImportConstants.ExecuteSQLStoredProcedure && this.ItemAction == ItemActionOptions.Delete) ? this.MetaDataRuleSettings.DeleteRuleSettings.ImportIfRuleSatisfied : this.MetaDataRuleSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             this.ConnectorItemValidation = true;
                         }
