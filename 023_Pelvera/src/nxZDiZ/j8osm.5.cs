@@ -359,7 +359,7 @@ namespace nxZDiZ
 					metadataRuleValidationResult = kr(out text);
 					if (metadataRuleValidationResult == MetadataRuleValidationResult.Satisfied)
 					{
-						if (gn.UpdateRuleSettings.ImportIfRuleSatisfied || gn.DeleteRuleSettings.ImportIfRuleSatisfied)
+						if ((ZLQ3L == b.y.Ћ() && gz == ItemActionOptions.Delete) ? gn.DeleteRuleSettings.ImportIfRuleSatisfied : gn.UpdateRuleSettings.ImportIfRuleSatisfied)
 						{
 							hf = true;
 						}
