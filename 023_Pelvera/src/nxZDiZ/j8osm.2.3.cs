@@ -592,9 +592,9 @@ namespace nxZDiZ
                     ruleResult = lh(out ruleMessage);
                     if (ruleResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        // A satisfied rule sets dy only if either setting imports on satisfaction.
-                        // Otherwise dy keeps its prior value.
-                        if (fl.UpdateRuleSettings.ImportIfRuleSatisfied || fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        // A satisfied rule sets dy only if the setting that matches the action
+                        // imports on satisfaction. Otherwise dy keeps its prior value.
+                        if ((ZLQ3L == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -790,7 +790,7 @@ namespace nxZDiZ
                     ruleResult = lh(out ruleMessage);
                     if (ruleResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        if (fl.UpdateRuleSettings.ImportIfRuleSatisfied || fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        if ((ZLQ3L == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
