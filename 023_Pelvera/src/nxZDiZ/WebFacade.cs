@@ -586,10 +586,10 @@ namespace nxZDiZ
 
                     if (_result == MetadataRuleValidationResult.Satisfied)
                     {
-                        // Under a satisfied rule, the item is imported only when one of the
-                        // ImportIfRuleSatisfied flags is set; otherwise _metadataColumnsUpdated
-                        // keeps its earlier value.
-                        if (_MdRule.UpdateRuleSettings.ImportIfRuleSatisfied || _MdRule.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        // Under a satisfied rule, the item is imported only when the
+                        // ImportIfRuleSatisfied flag matching the action is set; otherwise
+                        // _metadataColumnsUpdated keeps its earlier value.
+                        if ((_TemplateVersion == TemplateVersionSettings.SharePoint2013 && _ItemAction == ItemActionOptions.Delete) ? _MdRule.DeleteRuleSettings.ImportIfRuleSatisfied : _MdRule.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             _metadataColumnsUpdated = true;
                         }
