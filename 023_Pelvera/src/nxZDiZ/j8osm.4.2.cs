@@ -212,9 +212,9 @@ namespace nxZDiZ
                         // If that also fails, or no alternate is set, dj marks the message as a
                         // warning rather than an error.
                         if ((false == string.IsNullOrEmpty(this.itg8QZ))) {
-                            // This reads cz without a null check, so it relies on cz having been
-                            // set whenever a status error reaches this point.
-                            if ((System.String.Equals(this.cz.MetadataSettings.AlternateFolderContentApprovalStatus, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
+                            // Without cz there is no alternate status, and the warning branch is
+                            // taken.
+                            if ((this.cz != null) && (System.String.Equals(this.cz.MetadataSettings.AlternateFolderContentApprovalStatus, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
                             {
                                 this.itg8QZ = this.it(this.cz.MetadataSettings.AlternateFolderContentApprovalStatus, true);
                                 if (string.IsNullOrEmpty(this.itg8QZ))
