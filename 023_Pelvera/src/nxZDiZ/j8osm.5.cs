@@ -181,11 +181,11 @@ namespace nxZDiZ
 						// A failure to resolve the status falls back to the alternate status from
 						// hd. Unless the alternate equals the value from adz, it is resolved the
 						// same way; hn marks that a fallback was used, so the message is kept as
-						// plain status text rather than being reported as a warning. hd is read
-						// here without a null check.
+						// plain status text rather than being reported as a warning. Without hd
+						// there is no alternate status, and the fallback branch is taken.
 						if (!string.IsNullOrEmpty(itg8QZ))
 						{
-							if (!string.Equals(hd.MetadataSettings.AlternateFolderContentApprovalStatus, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
+							if (hd != null && !string.Equals(hd.MetadataSettings.AlternateFolderContentApprovalStatus, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								itg8QZ = mv(hd.MetadataSettings.AlternateFolderContentApprovalStatus, true);
 								if (string.IsNullOrEmpty(itg8QZ))
