@@ -253,11 +253,11 @@ namespace nxZDiZ
 
                                 if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
                                 {
-                                    // Columns of type asl are stored as Int32. kq and pjszUZ round
-                                    // source values to match.
+                                    // Columns of type asl are stored as double, so kq and pjszUZ
+                                    // keep the fractional part of source values.
                                     XDP31.Columns.Add(new DataColumn
                                                    (code.d6vDpZ() + b.y.ask(),
-                                                    typeof(Int32)));
+                                                    typeof(double)));
                                 }
 
                                 #endregion Number
@@ -772,11 +772,9 @@ namespace nxZDiZ
                                     #region
                                     if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString()))
                                     {
-                                        // double.Parse uses the current culture. Convert.ToInt32
-                                        // rounds to even, so "2.5" becomes 2 and "3.5" becomes 4.
-                                        // Text that is not numeric throws, and the rest of the row
-                                        // is skipped.
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = Convert.ToInt32(double.Parse(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString()));
+                                        // double.Parse uses the current culture. Text that is not
+                                        // numeric throws, and the rest of the row is skipped.
+                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString());
                                     }
                                     else
                                         qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0;
@@ -876,9 +874,9 @@ namespace nxZDiZ
                                         #region
                                         if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.d6vDpZ()].ToString()))
                                         {
-                                            // Same conversion rules as in kq: rounding to even and
-                                            // parsing in the current culture.
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = Convert.ToInt32(double.Parse(liveRow.TqrxlZ()[code.d6vDpZ()].ToString()));
+                                            // Same conversion rule as in kq: parsing in the
+                                            // current culture.
+                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(liveRow.TqrxlZ()[code.d6vDpZ()].ToString());
                                         }
                                         else
                                             qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0;
