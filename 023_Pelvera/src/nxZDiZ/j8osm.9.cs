@@ -198,12 +198,12 @@ namespace nxZDiZ
                     {
                         if (field.q4CKF() && field.d6vDpZ() != u.xn() && !this.XDP31.Columns.Contains(field.d6vDpZ() + u.xp()))
                         {
-                            // The column type follows the field type: DateTime, Number (int),
+                            // The column type follows the field type: DateTime, Number (double),
                             // Currency (double), and string for all other types.
                             if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
                                 this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(DateTime)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(int)));
+                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
                                 this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
                             else
@@ -701,11 +701,10 @@ namespace nxZDiZ
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                 {
-                                    // The value is parsed as double and then rounded to int.
-                                    // Convert.ToInt32 rounds halves to even, so 2.5 gives 2 and
-                                    // 3.5 gives 4. An empty value stores 0.
+                                    // The value is parsed as double, so a fractional part is
+                                    // kept. An empty value stores 0.
                                     if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = Convert.ToInt32(double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString()));
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
                                     else
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
                                 }
@@ -782,10 +781,9 @@ namespace nxZDiZ
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                 {
-                                    // Same rounding rule: the value is parsed as double, then
-                                    // rounded half to even into int.
+                                    // Same rule: the value is parsed as double.
                                     if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = Convert.ToInt32(double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString()));
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
                                     else
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
                                 }
