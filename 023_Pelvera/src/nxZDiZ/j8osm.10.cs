@@ -76,11 +76,8 @@ namespace nxZDiZ
                                             if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
                                             {
                                                 // The text is parsed as a double in the current
-                                                // culture and then rounded to an int.
-                                                // Convert.ToInt32 rounds halves to even, so "2.5"
-                                                // becomes 2 and "3.5" becomes 4. A value outside the
-                                                // int range throws and ends the copy for this item.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = Convert.ToInt32(double.Parse(e.TqrxlZ()[f.d6vDpZ()].ToString()));
+                                                // culture, so a fractional part is kept.
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.TqrxlZ()[f.d6vDpZ()].ToString());
                                             }
                                             else
                                             {
