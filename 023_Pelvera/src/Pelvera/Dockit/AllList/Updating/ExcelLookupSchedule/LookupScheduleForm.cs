@@ -527,11 +527,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
 
                             SetContentTypeSource(strContentTypeVal, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Function);
                             strFCTValue = FindContentType(e, strContentTypeVal, isFolder);
-                            // The format is applied even when FindContentType succeeded. As a
-                            // result, strFCTValue is empty only if the format itself yields an
-                            // empty string, and a non-empty result enters the alternate and error
-                            // handling below.
-                            strFCTValue =
+                            // A failure message is formatted together with errorMessage before it
+                            // enters the alternate and error handling below.
+                            if (!string.IsNullOrEmpty(strFCTValue))
+                                strFCTValue =
                                     string.Format(StringResources.Current.FunctionResultFormat(),
                                    strFCTValue, errorMessage);
                             break;
@@ -618,7 +617,8 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                         case MetadataContentTypeOptions.Function:
                             strContentTypeVal = EvaluateFunction(_importSettings.Metadata.FileContentType, _lookupFileData, out errorMessage);
                             strFCTValue = FindContentType(e, strContentTypeVal, isFolder);
-                            strFCTValue =
+                            if (!string.IsNullOrEmpty(strFCTValue))
+                                strFCTValue =
                                     string.Format(StringResources.Current.FunctionResultFormat(),
                                    strFCTValue, errorMessage);
                             break;
