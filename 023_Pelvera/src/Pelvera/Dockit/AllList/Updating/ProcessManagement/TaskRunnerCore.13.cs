@@ -500,11 +500,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             AddContentTypeInUsedList(contentTypeId, ContentTypeSource.Function);
 
                             _contentTypeErrorDescription = SetContentType(item, contentTypeId, isFolderItem);
-                            // The description is always rebuilt through this format, whether or
-                            // not SetContentType reported an error. Whether the later empty-check
-                            // sees text therefore depends on what the ErrorLabel resource
-                            // produces.
-                            _contentTypeErrorDescription = string.Format(Resources.ErrorLabel, _contentTypeErrorDescription, _FunctionerrorMessage);
+                            // Only an error from SetContentType is rebuilt through this format,
+                            // so a content type that was set leaves the description empty.
+                            if (!string.IsNullOrEmpty(_contentTypeErrorDescription))
+                                _contentTypeErrorDescription = string.Format(Resources.ErrorLabel, _contentTypeErrorDescription, _FunctionerrorMessage);
                             break;
 
                         case MetadataContentTypeOptions.Metadata:
@@ -589,7 +588,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         case MetadataContentTypeOptions.Function:
                             string value = Evaluate(_taskSettings.Metadata.FileContentType, _metadataRow, out _FunctionerrorMessage);
                             _contentTypeErrorDescription = SetContentType(item, value, isFolderItem);
-                            _contentTypeErrorDescription = string.Format(Resources.ErrorLabel, _contentTypeErrorDescription, _FunctionerrorMessage);
+                            if (!string.IsNullOrEmpty(_contentTypeErrorDescription))
+                                _contentTypeErrorDescription = string.Format(Resources.ErrorLabel, _contentTypeErrorDescription, _FunctionerrorMessage);
                             break;
 
                         case MetadataContentTypeOptions.Metadata:
