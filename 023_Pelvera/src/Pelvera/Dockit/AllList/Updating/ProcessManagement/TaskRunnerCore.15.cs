@@ -624,7 +624,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         contentTypeName = Evaluate(_taskSettings.Metadata.FolderContentType, _metadataRow, out _FunctionerrorMessage);
                         AddContentTypeInUsedList(contentTypeName, ContentTypeSource.Function);
                         _contentTypeErrorDescription = SetContentType(targetFolder, contentTypeName);
-                        _contentTypeErrorDescription = string.Format(i.mq(), _contentTypeErrorDescription, _FunctionerrorMessage);
+                        if (!string.IsNullOrEmpty(_contentTypeErrorDescription))
+                            _contentTypeErrorDescription = string.Format(i.mq(), _contentTypeErrorDescription, _FunctionerrorMessage);
                         break;
 
                     case MetadataContentTypeOptions.LookupField:
