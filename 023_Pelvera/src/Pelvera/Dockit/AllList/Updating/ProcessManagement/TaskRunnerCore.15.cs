@@ -300,11 +300,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         }
                     }
                     // The created-by field is written only for a valid folder, and only when
-                    // result is not negative.
+                    // a lookup resolved a user id.
                     if (targetFolder.IsValid())
                     {
                         Field createdByField = _destinationList.Fields.Load(i.fc());
-                        if ((string.IsNullOrEmpty(errorMessage) && result >= 0) || result >= 0)
+                        if (result > 0)
                         {
                             targetFolder.Properties.AddPropertyValue(createdByField, _folderCreatedById);
                         }
@@ -556,7 +556,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     {
                         Field modifiedByField = _destinationList.Fields.Load(i.fd());
 
-                        if ((string.IsNullOrEmpty(errorMessage) && result >= 0) || result >= 0)
+                        if (result > 0)
                         {
                             targetFolder.Properties.AddPropertyValue(modifiedByField, _folderModifiedById);
                         }
