@@ -136,10 +136,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     result = Resources.AlternateUserName + _userName + Resources.IsValid;
                                 }
 
-                                // A successful mapping here does not clear result. So the domain
-                                // mapping below still runs and may replace _fileCreatedById, and
-                                // the final error text is still recorded even when a mapping
-                                // resolved the user.
+                                // A successful mapping clears result, so the domain mapping below
+                                // does not run and no error text is recorded.
                                 if (!string.IsNullOrEmpty(result) && !_haswarning)
                                 {
                                     _permissionMappingSettings = PermissionsMappingSettings.CreateInstance(_taskSettings.Lookup.UserTemplateName, true, false, false);
@@ -158,6 +156,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     {
                                         _fileCreatedById = _destinationList.GetUserID(strUserName, UserIDQueryType.SharePointRemotingUserName, out _fileCreatedByLoginName);
                                         Id = Convert.ToInt32(_fileCreatedById);
+                                        if (Id > 0)
+                                        {
+                                            result = string.Empty;
+                                        }
                                     }
                                     if (Id <= 0)
                                     {
@@ -209,6 +211,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     {
                                         _fileCreatedById = _destinationList.GetUserID(strUserName, UserIDQueryType.SharePointRemotingUserName, out _fileCreatedByLoginName);
                                         Id = Convert.ToInt32(_fileCreatedById);
+                                        if (Id > 0)
+                                        {
+                                            result = string.Empty;
+                                        }
                                     }
                                     if (Id <= 0)
                                     {
@@ -363,8 +369,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     result = Resources.AlternateUserName + _userName + Resources.IsValidModifiedByLabel;
                                 }
 
-                                // A mapping success does not clear result, so the domain mapping
-                                // still runs after a user-mapping match.
+                                // A mapping success clears result, so the domain mapping does not
+                                // run after a user-mapping match.
                                 if (!string.IsNullOrEmpty(result) && !_haswarning)
                                 {
                                     _permissionMappingSettings = PermissionsMappingSettings.CreateInstance(_taskSettings.Lookup.UserTemplateName, true, false, false);
@@ -383,6 +389,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     {
                                         _fileModifiedById = _destinationList.GetUserID(strUserName, UserIDQueryType.SharePointRemotingUserName, out _fileModifiedByLoginName);
                                         Id = Convert.ToInt32(_fileModifiedById);
+                                        if (Id > 0)
+                                        {
+                                            result = string.Empty;
+                                        }
                                     }
                                     if (Id <= 0)
                                     {
@@ -423,6 +433,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     {
                                         _fileModifiedById = _destinationList.GetUserID(strUserName, UserIDQueryType.SharePointRemotingUserName, out _fileModifiedByLoginName);
                                         Id = Convert.ToInt32(_fileModifiedById);
+                                        if (Id > 0)
+                                        {
+                                            result = string.Empty;
+                                        }
                                     }
                                     if (Id <= 0)
                                     {
