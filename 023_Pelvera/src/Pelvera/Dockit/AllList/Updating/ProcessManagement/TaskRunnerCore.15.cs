@@ -216,6 +216,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 if (_folderCreatedById != null)
                                 {
                                     result = Convert.ToInt32(_folderCreatedById);
+                                    if (result > 0)
+                                    {
+                                        errorMessage = string.Empty;
+                                    }
                                 }
                             }
                             if (result <= 0)
@@ -277,6 +281,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 if (_folderCreatedById != null)
                                 {
                                     result = Convert.ToInt32(_folderCreatedById);
+                                    if (result > 0)
+                                    {
+                                        errorMessage = string.Empty;
+                                    }
                                 }
                             }
                             if (result <= 0)
@@ -492,6 +500,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             if (_folderModifiedById != null)
                             {
                                 result = Convert.ToInt32(_folderModifiedById);
+                                if (result > 0)
+                                {
+                                    errorMessage = string.Empty;
+                                }
                             }
                             if (result <= 0)
                             {
@@ -543,6 +555,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             if (_folderModifiedById != null)
                             {
                                 result = Convert.ToInt32(_folderModifiedById);
+                                if (result > 0)
+                                {
+                                    errorMessage = string.Empty;
+                                }
                             }
                             if (result <= 0)
                             {
