@@ -153,6 +153,10 @@ namespace Pelvera.DocKIT.AllList.Updating
                             {
                                 _folderCreatedByUserId = _siteConnection.GetService().GetUserId(changeCreatedBy, UserIDQueryType.AuthenticationName, ref _folderCreatedByLoginName);
                                 i = Convert.ToInt32(_folderCreatedByUserId);
+                                if (i > 0)
+                                {
+                                    _status = "";
+                                }
                             }
                             // If no mapping Destination was found, i keeps its earlier value, so
                             // an id resolved in an earlier step can hide the failure here.
@@ -206,6 +210,10 @@ namespace Pelvera.DocKIT.AllList.Updating
                             {
                                 _folderCreatedByUserId = _siteConnection.GetService().GetUserId(allDomainsWithDestination, UserIDQueryType.AuthenticationName, ref _folderCreatedByLoginName);
                                 i = Convert.ToInt32(_folderCreatedByUserId);
+                                if (i > 0)
+                                {
+                                    _status = "";
+                                }
                             }
 
                             if (i <= 0)
@@ -371,6 +379,10 @@ namespace Pelvera.DocKIT.AllList.Updating
                             // overwritten.
                             _folderModifiedByUserId = _siteConnection.GetService().GetUserId(changeCreatedBy, UserIDQueryType.AuthenticationName, ref _folderModifiedByLoginName);
                             j = Convert.ToInt32(_folderModifiedByUserId);
+                            if (j > 0)
+                            {
+                                _status1 = "";
+                            }
                             if (j <= 0)
                             {
                                 _status1 = _n168158aaed90791b9ba99986.__n43bf56ad7e7e839e3510b51f() + _returnedDestinationOption1 + _n168158aaed90791b9ba99986.__nd9f20789dafeb640ac1b14be();
@@ -413,6 +425,10 @@ namespace Pelvera.DocKIT.AllList.Updating
                             // so j always reflects this final attempt.
                             _folderModifiedByUserId = _siteConnection.GetService().GetUserId(allDomainsWithDestination, UserIDQueryType.AuthenticationName, ref _folderModifiedByLoginName);
                             j = Convert.ToInt32(_folderModifiedByUserId);
+                            if (j > 0)
+                            {
+                                _status1 = "";
+                            }
                             if (j <= 0)
                             {
                                 _status1 = _n168158aaed90791b9ba99986.__n43bf56ad7e7e839e3510b51f() + _returnedDestinationOption1 + _n168158aaed90791b9ba99986.__nd9f20789dafeb640ac1b14be();
