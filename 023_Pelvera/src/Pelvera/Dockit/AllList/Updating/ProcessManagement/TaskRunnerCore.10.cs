@@ -677,8 +677,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
 
         /// <summary>
-        /// Attaches the files directly inside folderPath. errorMessage is empty on full success, or
-        /// holds one line per failed file.
+        /// Attaches the files inside folderPath and its subfolders. errorMessage is empty on full
+        /// success, or holds one line per failed file.
         /// </summary>
         private void AddAttachmentFolder(AllListManager.ListItem item, string folderPath, out string errorMessage)
         {
@@ -688,7 +688,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             StringBuilder errorString = new StringBuilder();
             try
             {
-                filePaths = System.IO.Directory.GetFiles(folderPath);
+                filePaths = System.IO.Directory.GetFiles(folderPath, "*", SearchOption.AllDirectories);
                 errorMessage = string.Empty;
                 if (filePaths != null && filePaths.Length != 0)
                 {
