@@ -240,6 +240,7 @@ namespace Pelvera.XPlica.Exporting.Model
                 _fileName = metadataFile;
                 _sheetName = sheetName;
 
+                _lookupTable = new DataTable();
                 if (DataFileReader.Fill(this))
                 {
                     if (_lookupTable.Columns.IndexOf(CommonStrings.m_sPathToMetadataColumnHeader) == -1)
