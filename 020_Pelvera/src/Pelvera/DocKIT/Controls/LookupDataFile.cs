@@ -138,6 +138,7 @@ namespace Pelvera.DocKIT.Controls
             {
                  _fileName = metadataFile;
                  _sheetName = sheetName;
+                _lookupTable = new DataTable();
                 if (DataFileReader.Fill(this))
                 {
                     if (_lookupTable.Columns.IndexOf("Path") == -1)
