@@ -209,8 +209,8 @@ using Pelvera.Dockit.AllList.Updating.ListManagement;
 				_fileName = metadataFile;
 				_sheetName = sheetName;
 
-				// Unlike the paged overload, the old _lookupTable is not disposed here, and no
-				// connection is closed afterwards.
+				// Unlike the paged overload, no connection is closed afterwards.
+				_lookupTable = new DataTable();
 				if (DataFileReader.Fill(this))
 				{
 					if (_lookupTable.Columns.IndexOf(i.е()) == -1)
