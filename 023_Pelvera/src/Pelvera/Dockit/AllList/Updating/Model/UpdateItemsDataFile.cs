@@ -375,6 +375,7 @@ namespace Pelvera.Dockit.AllList.Updating.Model
                 _fileName = metadataFile;
                 _sheetName = sheetName;
 
+                _dataTable = new DataTable();
                 if (DataFileReader.Fill(this))
                 {
                     if (_dataTable.Columns.IndexOf(ListManagement.i.е()) == -1)
