@@ -152,6 +152,10 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
             : base(login, userID)
         {
             _updateItems = null;
+            ErrorNumbers.Add(-700);
+            ErrorNumbers.Add(-702);
+            ErrorNumbers.Add(-703);
+            ErrorNumbers.Add(-704);
 
             SetFilePath(settingsFile);
         }
