@@ -52,8 +52,9 @@ namespace Pelvera.Dockit.AllList.Updating.Model
             : base(taskName, taskType)
         {
             _updateItems = null;
-            // Only this constructor adds the codes -700, -702, -703 and -704. The parameterless
-            // one, which XmlSerializer uses, adds none and relies on the saved ErrorNumbers list.
+            // The constructors of new tasks add the codes -700, -702, -703 and -704. The
+            // parameterless one, which XmlSerializer uses, adds none and relies on the saved
+            // ErrorNumbers list.
             ErrorNumbers.Add(-700);
             ErrorNumbers.Add(-702);
             ErrorNumbers.Add(-703);
@@ -70,7 +71,10 @@ namespace Pelvera.Dockit.AllList.Updating.Model
             : base(taskName, taskType)
         {
             _updateItems = null;
-            // This constructor adds no error codes.
+            ErrorNumbers.Add(-700);
+            ErrorNumbers.Add(-702);
+            ErrorNumbers.Add(-703);
+            ErrorNumbers.Add(-704);
             TaskSettingsPath = taskSettingsPath;
         }
 
@@ -168,7 +172,7 @@ namespace Pelvera.Dockit.AllList.Updating.Model
             }
 
             // With paging on, the rows are not read here.
-            if (!Paginate)
+            if (!Paginate && _updateItems != null)
             {
                 _updateItems.Read();
             }
