@@ -235,9 +235,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     this._taskSettings.Metadata.FolderCreatedByOptions = this._mappingSettings.MetadataSettings.FolderCreatedByOptions.ToTaskOption();
                     this._taskSettings.Metadata.FolderCreatedBy = this._mappingSettings.MetadataSettings.FolderCreatedBy;
 
-                    // The modified-by import flag is taken from ImportFileModifiedBy, while every
-                    // other value here comes from a Folder setting.
-                    this._taskSettings.Metadata.ImportFolderModifiedBy = this._mappingSettings.MetadataSettings.ImportFileModifiedBy;
+                    this._taskSettings.Metadata.ImportFolderModifiedBy = this._mappingSettings.MetadataSettings.ImportFolderModifiedBy;
                     this._taskSettings.Metadata.FolderModifiedByOptions = this._mappingSettings.MetadataSettings.FolderModifiedByOptions.ToTaskOption();
                     this._taskSettings.Metadata.FolderModifiedBy = this._mappingSettings.MetadataSettings.FolderModifiedBy;
 
