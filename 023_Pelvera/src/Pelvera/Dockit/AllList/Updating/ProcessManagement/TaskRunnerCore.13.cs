@@ -74,16 +74,17 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     result = Resources.LookupColumn + _taskSettings.Metadata.FileCreatedBy + Resources.DoesNotExistInLookupFile;
                                 }
 
-                                // This lookup runs even when the column is missing, using the name
-                                // left from earlier. If that lookup fails, the missing-column
-                                // message is replaced by the user-ID message.
-                                _fileCreatedById = _destinationList.GetUserID(_fileCreatedBy, UserIDQueryType.SharePointRemotingUserName, out _fileCreatedByLoginName);
-
-                                Id = Convert.ToInt32(_fileCreatedById);
-
-                                if (Id <= 0)
+                                // The lookup runs only when the column is there.
+                                if (string.IsNullOrEmpty(result))
                                 {
-                                    result = Resources.DestinationFileCreatedUserID + StringFormat.Quotes(_fileCreatedBy);
+                                    _fileCreatedById = _destinationList.GetUserID(_fileCreatedBy, UserIDQueryType.SharePointRemotingUserName, out _fileCreatedByLoginName);
+
+                                    Id = Convert.ToInt32(_fileCreatedById);
+
+                                    if (Id <= 0)
+                                    {
+                                        result = Resources.DestinationFileCreatedUserID + StringFormat.Quotes(_fileCreatedBy);
+                                    }
                                 }
                             }
                             break;
@@ -307,12 +308,15 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     result = Resources.LookupColumn + _taskSettings.Metadata.FileModifiedBy + Resources.DoesNotExistInLookupFile;
                                 }
 
-                                _fileModifiedById = _destinationList.GetUserID(_fileModifiedBy, UserIDQueryType.SharePointRemotingUserName, out _fileModifiedByLoginName);
-                                Id = Convert.ToInt32(_fileModifiedById);
-
-                                if (Id <= 0)
+                                if (string.IsNullOrEmpty(result))
                                 {
-                                    result = Resources.FileModifiedUserID + StringFormat.Quotes(_fileModifiedBy);
+                                    _fileModifiedById = _destinationList.GetUserID(_fileModifiedBy, UserIDQueryType.SharePointRemotingUserName, out _fileModifiedByLoginName);
+                                    Id = Convert.ToInt32(_fileModifiedById);
+
+                                    if (Id <= 0)
+                                    {
+                                        result = Resources.FileModifiedUserID + StringFormat.Quotes(_fileModifiedBy);
+                                    }
                                 }
                             }
                             break;
