@@ -191,8 +191,7 @@ namespace nxZDiZ
                         
                         // First fallback. The value is looked up as a source user in the user
                         // template, and the first match is taken without regard to case. If no
-                        // user matches, jn is called again with an empty string, and its error
-                        // replaces the earlier one.
+                        // user matches, jn is not called again and the earlier error stands.
                         if(! String.IsNullOrEmpty(errorMessage))
                         {
                             dx = PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(fl.Lookup.UserTemplateName, true, false);
@@ -209,7 +208,10 @@ namespace nxZDiZ
                                         break;
                                     }
                                 }
-                                errorMessage = jn(target, field, mappedUser, out resolvedValue);
+                                if(!String.IsNullOrEmpty(mappedUser))
+                                {
+                                    errorMessage = jn(target, field, mappedUser, out resolvedValue);
+                                }
                             }
                         }
                         
