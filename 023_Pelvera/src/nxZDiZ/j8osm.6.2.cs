@@ -491,8 +491,7 @@ namespace nxZDiZ {
                         {
                             // After a failed conversion the user template is loaded again for each
                             // field. The raw value is looked up case-insensitively. With no match,
-                            // an empty string is retried, which clears the error only if jn
-                            // accepts empty.
+                            // nothing is retried and the error stands.
                             this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
                             if ((this.dx != null))
                             {
@@ -506,7 +505,10 @@ namespace nxZDiZ {
                                         break;
                                     }
                                 }
-                                error = this.jn(item, field, mappedUser, out fieldValue);
+                                if ((string.IsNullOrEmpty(mappedUser) == false))
+                                {
+                                    error = this.jn(item, field, mappedUser, out fieldValue);
+                                }
                             }
                         }
                         if ((string.IsNullOrEmpty(error) == false))
@@ -764,7 +766,10 @@ namespace nxZDiZ {
                                     break;
                                 }
                             }
-                            error = this.jn(item, field, mappedUser, out fieldValue);
+                            if ((string.IsNullOrEmpty(mappedUser) == false))
+                            {
+                                error = this.jn(item, field, mappedUser, out fieldValue);
+                            }
                         }
                         if ((string.IsNullOrEmpty(error) == false))
                         {
