@@ -119,15 +119,18 @@ namespace nxZDiZ
                                 foreach (Pelvera.DocKIT.Controls.MappingUsers user in users)
                                 {
                                     // The user list is matched against the current value without
-                                    // regard to case. The first match wins. With no match, the
-                                    // empty string is applied below.
+                                    // regard to case. The first match wins. With no match,
+                                    // nothing is applied below.
                                     if (string.Equals(user.Source, value, StringComparison.InvariantCultureIgnoreCase))
                                     {
                                         mappedUser = user.Destination;
                                         break;
                                     }
                                 }
-                                error = this.ApplyFieldValue(item, field, mappedUser, out resultValue);
+                                if (!string.IsNullOrEmpty(mappedUser))
+                                {
+                                    error = this.ApplyFieldValue(item, field, mappedUser, out resultValue);
+                                }
                             }
                         }
 
@@ -360,7 +363,10 @@ namespace nxZDiZ
                                         break;
                                     }
                                 }
-                                error = this.ApplyFieldValue(item, field, mappedUser, out resultValue);
+                                if (!string.IsNullOrEmpty(mappedUser))
+                                {
+                                    error = this.ApplyFieldValue(item, field, mappedUser, out resultValue);
+                                }
                             }
                         }
 
@@ -779,7 +785,10 @@ namespace nxZDiZ
                                         break;
                                     }
                                 }
-                                error = this.ApplyFieldValue(item, field, mappedUser, out resultValue);
+                                if (!string.IsNullOrEmpty(mappedUser))
+                                {
+                                    error = this.ApplyFieldValue(item, field, mappedUser, out resultValue);
+                                }
                             }
                         }
 
