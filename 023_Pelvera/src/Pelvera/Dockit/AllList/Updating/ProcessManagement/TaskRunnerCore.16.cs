@@ -412,14 +412,17 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             foreach (MappingUsers mappedUser in userMapping)
                             {
                                 // The comparison is exact apart from case, with no trimming. When
-                                // nothing matches, an empty name is written.
+                                // nothing matches, nothing is written.
                                 if (string.Equals(mappedUser.Source, metadataValue, StringComparison.InvariantCultureIgnoreCase))
                                 {
                                     updateUserName = mappedUser.Destination;
                                     break;
                                 }
                             }
-                            compiledMetadataName = SetMetadataValue(targetFolder, externalField, updateUserName, out changedBy);  
+                            if (!string.IsNullOrEmpty(updateUserName))
+                            {
+                                compiledMetadataName = SetMetadataValue(targetFolder, externalField, updateUserName, out changedBy);
+                            }
                         }
                     }
                     if (!string.IsNullOrEmpty(compiledMetadataName))
