@@ -193,14 +193,18 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         List<DeleteRules> _deleteRules = _taskSettings.deleteRules;
                         // The update and delete rules are turned into separate condition strings.
                         // Both builders reset and then set _applyImportConditionForFolders, so
-                        // when both lists are present the delete rules decide the final value.
+                        // when both lists are present the update result is kept and combined
+                        // with the delete one.
+                        bool applyImportConditionForUpdate = true;
                         if (_rules != null && _rules.Count > 0)
                         {
                             PrepareUpdateQueryString(_rules);
+                            applyImportConditionForUpdate = _applyImportConditionForFolders;
                         }
                         if (_deleteRules != null && _deleteRules.Count > 0)
                         {
                             PrepareDeleteQueryString(_deleteRules);
+                            _applyImportConditionForFolders = _applyImportConditionForFolders && applyImportConditionForUpdate;
                         }
                     }
                     catch (Exception ex)
@@ -453,11 +457,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                         else
                                         {
                                             DateTime date = DateTime.MinValue;
-                                            // Any value that parses as a date is treated as a UTC
-                                            // date, whatever the column type. For example,
+                                            // On a date column, a value that parses as a date is
+                                            // treated as a UTC date. For example,
                                             // "2020-01-02" becomes 2020-01-02T00:00:00Z. The
                                             // value is wrapped in quotes.
-                                            if (DateTime.TryParse(subrules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out date))
+                                            if (mapping.Type == ExportSourceType.DateTimeField && DateTime.TryParse(subrules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out date))
                                             {
                                                 eRules.InternalRule = eRules.InternalRule + subrules.Relation + "[" + subrules.InternalName + "]" + " " + subrules.Operator + " " + "'" + date.ToString("s") + "Z" + "'";
                                                 break;
