@@ -628,7 +628,7 @@ namespace nxZDiZ
                             catch(Exception ex)
                             {
                                 modifiedDateError = u.akk() + ex.Message + u.akl() + modifiedDateSource + u.aaf();
-                                ei = DateTime.MinValue;
+                                ej = DateTime.MinValue;
                             }
                             break;
                             
