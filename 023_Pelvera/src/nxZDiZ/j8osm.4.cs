@@ -621,7 +621,7 @@ namespace nxZDiZ
                                 catch (Exception ex)
                                 {
                                     modifiedError = b.y.afk() + ex.Message + b.y.afl() + message + b.y.afm();
-                                    hp = DateTime.MinValue;
+                                    hq = DateTime.MinValue;
                                 }
                                 break;
                             }
