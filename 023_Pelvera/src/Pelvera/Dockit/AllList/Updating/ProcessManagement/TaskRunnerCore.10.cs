@@ -158,7 +158,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             // matched row the previous status and comment stay as they are.
                             if (foundRows != null && foundRows.Length != 0)
                             {
-                                if (_metadataTable.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
+                                if (foundRows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
                                 {
                                     _contentApprovalStatusErrorDescription =
                                             SetContentApprovalStatus(foundRows[0][
@@ -192,7 +192,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             case MetadataApproverCommentOptions.UseMetadata:
                                 // If the comment column is absent or no row matched, the comment
                                 // keeps its earlier value, which was cleared above.
-                                if ((foundRows != null) && (foundRows.Length > 0) && (_metadataTable.Columns.Contains(
+                                if ((foundRows != null) && (foundRows.Length > 0) && (foundRows[0].Table.Columns.Contains(
                                     _taskSettings.Metadata.FileContentApprovalStatusComment)))
                                 {
                                     _contentApprovalStatusComment =
