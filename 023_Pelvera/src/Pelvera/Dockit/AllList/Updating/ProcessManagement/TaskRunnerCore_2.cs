@@ -285,7 +285,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 {
                                     // A missing column yields an error description, which then
                                     // goes through the alternate-status fallback below.
-                                    if (this._metadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusColumnName))
+                                    if (dataRows[0].Table.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusColumnName))
                                     {
                                         this._contentApprovalStatusErrorDescription = this.SetContentApprovalStatus(dataRows[0][this._taskSettings.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
                                     }
@@ -318,7 +318,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
                                     if ((((dataRows != null)
                                                 && (dataRows.Length != 0))
-                                                && (this._metadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusComment))))
+                                                && (dataRows[0].Table.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusComment))))
                                     {
                                         this._contentApprovalStatusComment = dataRows[0][this._taskSettings.Metadata.FolderContentApprovalStatusComment].ToString();
                                     }
