@@ -153,7 +153,7 @@ namespace nxZDiZ
                             // If the configured column is missing from the source table, an error
                             // naming the column is built instead of reading the row. A blank
                             // column name can therefore end up in the message.
-                            if (ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
                             {
                                 itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
@@ -187,7 +187,7 @@ namespace nxZDiZ
                             // If the comment column is missing or no row matched, fg keeps
                             // whatever the status switch set, which is an empty string in every
                             // branch that ran.
-                            if (rows != null && rows.Length != 0 && ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
                             {
                                 fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
                             }
@@ -387,7 +387,7 @@ namespace nxZDiZ
                     case ContentApprovalStatusOptions.MapFromColumn:
                         if (rows != null && rows.Length != 0)
                         {
-                            if (ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
                             {
                                 itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
@@ -413,7 +413,7 @@ namespace nxZDiZ
                             fg = "";
                             break;
                         case ApproverCommentOptions.MapFromColumn:
-                            if (rows != null && rows.Length != 0 && ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
                             {
                                 fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
                             }
