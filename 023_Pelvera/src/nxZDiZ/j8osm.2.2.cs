@@ -301,7 +301,6 @@ namespace nxZDiZ
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.xr(), a.y.amg(), ex.Message);
                     }
                 }
-                // Unlike the plain pass, the date kind is not reset to Utc here.
                 if (messages.Length == 0)
                 {
                     result = string.Empty;
@@ -315,6 +314,10 @@ namespace nxZDiZ
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.xr(), a.y.amg(), ex.Message);
                 return string.Empty;
+            }
+            finally
+            {
+                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
             }
             return result;
         }
