@@ -60,14 +60,19 @@ namespace nxZDiZ
                         List<DeleteRules> deleteRules = this.fl.deleteRules;
 
                         // A null or empty rule list leaves the filter for that action unset.
+                        // When both are present, the update result is kept and combined with
+                        // the delete one.
+                        bool gfUpdate = true;
                         if (updateRules != null && updateRules.Count > 0)
                         {
                             this.BuildUpdateRuleFilter(updateRules);
+                            gfUpdate = this.gf;
                         }
 
                         if (deleteRules != null && deleteRules.Count > 0)
                         {
                             this.BuildDeleteRuleFilter(deleteRules);
+                            this.gf = this.gf && gfUpdate;
                         }
                     }
                     catch (Exception ex)
@@ -153,8 +158,8 @@ namespace nxZDiZ
             {
                 StringBuilder filter = new StringBuilder();
                 // This resets the same gf that BuildUpdateRuleFilter sets.
-                // InitializeImportConditionTable calls the delete builder second, so when delete
-                // rules exist their result is the one that stays.
+                // InitializeImportConditionTable calls the delete builder second and combines
+                // its result with the update one.
                 this.gf = true;
                 foreach (DeleteRules deleteRules in rules)
                 {
@@ -277,7 +282,7 @@ namespace nxZDiZ
                                             // wrapped value.
                                             rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to()) + u.zt();
                                         }
-                                        else if (DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
+                                        else if (field.__nb0abfb095c5eae6afe17cf63() == u.xo() && DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
                                         {
                                             rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.zu() + dateTime.ToString(u.yd()) + u.xh();
                                         }
