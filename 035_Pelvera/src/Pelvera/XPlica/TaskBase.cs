@@ -132,10 +132,9 @@ namespace Pelvera.XPlica
             {
                 try
                 {
-                    // This always looks in the default tasks folder, whatever TaskSettingsPath
-                    // holds. Directory.GetCreationTime also accepts a file path. "Nil" is returned
-                    // only when an exception is thrown.
-                    DateTime creationTime = Directory.GetCreationTime(GetTaskSettingsFile(_taskName));
+                    // This follows a custom TaskSettingsPath when one is set. Directory.GetCreationTime
+                    // also accepts a file path. "Nil" is returned only when an exception is thrown.
+                    DateTime creationTime = Directory.GetCreationTime(TaskSettingsFile);
                     return creationTime.ToString();
                 }
                 catch(Exception ex)
@@ -154,7 +153,7 @@ namespace Pelvera.XPlica
             {
                 try
                 {
-                    DateTime lastWriteTime = Directory.GetLastWriteTime(GetTaskSettingsFile(_taskName));
+                    DateTime lastWriteTime = Directory.GetLastWriteTime(TaskSettingsFile);
                     return lastWriteTime.ToString();
                 }
                 catch (Exception ex)
