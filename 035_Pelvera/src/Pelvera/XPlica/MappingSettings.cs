@@ -18,6 +18,8 @@ namespace Pelvera.XPlica
         [XmlElement]
         public MetadataSettings MetadataSettings = new MetadataSettings();
 
+        private bool? loadedIsO365Template;
+
         public MappingSettings()
             : base("")
         {
@@ -42,11 +44,15 @@ namespace Pelvera.XPlica
                 settings = XmlSerializationManager<MappingSettings>.Deserialize(GetColumnMappingSettingsFile(templateName, isO365Template));
             else
                 settings = new MappingSettings(templateName);
+            if (settings != null)
+                settings.loadedIsO365Template = isO365Template;
             return settings;
         }
 
         public void Save()
         {
+            if (loadedIsO365Template.HasValue)
+                TaskManagerBase.IsO365Template = loadedIsO365Template.Value;
             XmlSerializationManager<MappingSettings>.Serialize(this, ColumnMappingSettingsFile);
         }
 
