@@ -28,6 +28,8 @@ namespace Pelvera.XPlica
         public ColumnOptions columnOptions = new ColumnOptions();
         public ColumnOption columnOption = new ColumnOption();
 
+        private bool? loadedIsO365Template;
+
         /// <summary>
         /// An empty name, or a template with no file yet, yields a fresh object carrying that name
         /// instead of reading from disk.
@@ -46,6 +48,8 @@ namespace Pelvera.XPlica
             {
                 settings = new ColumnCreationOptionsmanager(templateName);
             }
+            if (settings != null)
+                settings.loadedIsO365Template = isO365Template;
             return settings;
         }
 
@@ -55,6 +59,8 @@ namespace Pelvera.XPlica
         /// </summary>
         public void Save()
         {
+            if (loadedIsO365Template.HasValue)
+                TaskManagerBase.IsO365Template = loadedIsO365Template.Value;
             XmlSerializationManager<ColumnCreationOptionsmanager>.Serialize(this, ColumnCreationOptionsSettingsFile);
         }
 
