@@ -21,6 +21,8 @@ namespace Pelvera.XPlica
         [XmlElement]
         public PermissionsMapping PermissionsMapping = new PermissionsMapping();
 
+        private bool? loadedIsO365Template;
+
         public UserMappingSettings() : base("")
         {
         }
@@ -51,13 +53,17 @@ namespace Pelvera.XPlica
                 {
                     xMgrSix = new UserMappingSettings(templateName);
                 }
+                if (xMgrSix != null)
+                    xMgrSix.loadedIsO365Template = isO365Template;
                 return xMgrSix;
             }
-            return new UserMappingSettings(templateName); 
+            return new UserMappingSettings(templateName) { loadedIsO365Template = isO365Template };
         }
 
         public void Save(bool _isUserFile, bool _isDomainFile, bool _isPermission)
         {
+            if (loadedIsO365Template.HasValue)
+                TaskManagerBase.IsO365Template = loadedIsO365Template.Value;
             if (_isUserFile)
                 XmlSerializationManager<UserMappingSettings>.Serialize(this, base.UsersMappingSettingsFile);
             else if (_isDomainFile)
