@@ -858,10 +858,9 @@ namespace Pelvera.XPlica
         ///</summary>
         public static string GetTaskHistoryFile(string taskName)
         {
-            // There is no separator before "TaskHistory.XML", so task "T1" gives
-            // "T1TaskHistory.XML" in the history folder. This path differs from the one
-            // PrepareTaskHistory uses.
-            return (System.IO.Path.Combine(TaskManagerBase.TaskHistoryFolderPath, taskName) + "TaskHistory.XML");
+            // The history file sits in a folder named after the task. This path differs from
+            // the one PrepareTaskHistory uses.
+            return (System.IO.Path.Combine(TaskManagerBase.TaskHistoryFolderPath, taskName) + "\\TaskHistory.XML");
 
         }
 
