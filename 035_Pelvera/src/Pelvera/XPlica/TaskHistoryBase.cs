@@ -106,10 +106,8 @@ namespace Pelvera.XPlica
         /// <returns>TaskHistory.xml file name</returns>
         public static string GetTaskHistoryFile(string taskName)
         {
-            // There is no separator between the task name and the file name, so task "Backup1"
-            // gives "<history folder>\Backup1TaskHistory.XML" and not a file inside a "Backup1"
-            // folder.
-            return (Path.Combine(TaskManagerBase.TaskHistoryFolderPath, taskName)) + "TaskHistory.XML";
+            // The history file sits in a folder named after the task.
+            return (Path.Combine(TaskManagerBase.TaskHistoryFolderPath, taskName)) + "\\TaskHistory.XML";
         }
         /// <summary>
         /// Prepares the history for the Task 
