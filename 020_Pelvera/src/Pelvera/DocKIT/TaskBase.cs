@@ -441,9 +441,8 @@ namespace Pelvera.DocKIT
 
         public static string GetTaskHistoryFile(string taskName)
         {
-            // The task name and "TaskHistory.XML" are joined with no separator, e.g.
-            // "C:\History\AlphaTaskHistory.XML".
-            return Path.Combine(TaskManager.TaskHistoryFolderPath, taskName) + "TaskHistory.XML";
+            // The history file sits in a folder named after the task.
+            return Path.Combine(TaskManager.TaskHistoryFolderPath, taskName) + "\\TaskHistory.XML";
         }
 
         private void PrepareTaskHistory()
