@@ -126,10 +126,8 @@ namespace Pelvera.DocKIT
         /// <returns>System.String</returns>
         public static string GetTaskHistoryFilePath(string taskName)
         {
-            // The task name is appended directly to the combined path with no separator, so task
-            // "Sales" yields "<task folder>\SalesTaskHistory.XML" beside the task folder rather
-            // than inside it.
-            return Path.Combine(AppStorage.MyTaskFolderPath, taskName) + "TaskHistory.XML";
+            // The history file sits in a folder named after the task.
+            return Path.Combine(AppStorage.MyTaskFolderPath, taskName) + "\\TaskHistory.XML";
         }
 
         /// <summary>
