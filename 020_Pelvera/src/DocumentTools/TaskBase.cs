@@ -566,7 +566,7 @@ namespace DocumentTools
         }
 		public static string GetHistoryPath(string tskname)
 		{
-            return Path.Combine(AppStorage.abo, tskname) + "TaskHistory.XML";
+            return Path.Combine(AppStorage.abo, tskname) + "\\TaskHistory.XML";
 		}
 		private void refresh()
 		{
