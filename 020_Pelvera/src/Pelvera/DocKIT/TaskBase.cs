@@ -110,9 +110,8 @@ namespace Pelvera.DocKIT
                 try
                 {
                     // The path given here is the Details.XML file itself, not its folder, and it
-                    // is always built under the shared tasks folder. It ignores TaskSettingsPath,
-                    // so a task saved elsewhere reports "Nil" or a wrong date.
-                    _temp = Directory.GetCreationTime(GetTaskSettingsFile(this.m_TaskName)).ToString();
+                    // follows a custom TaskSettingsPath when one is set.
+                    _temp = Directory.GetCreationTime(TaskSettingsFile).ToString();
                 }
                 catch (Exception ex)
                 {
@@ -132,7 +131,7 @@ namespace Pelvera.DocKIT
                 string _temp;
                 try
                 {
-                    _temp = Directory.GetLastWriteTime(GetTaskSettingsFile(this.m_TaskName)).ToString();
+                    _temp = Directory.GetLastWriteTime(TaskSettingsFile).ToString();
                 }
                 catch (Exception ex)
                 {
