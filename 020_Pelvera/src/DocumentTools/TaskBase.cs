@@ -123,7 +123,7 @@ namespace DocumentTools
                 string lastmodifieddate;
                 try
                 {
-                    lastmodifieddate = Directory.GetLastWriteTime(GetDetailsPath(_tn)).ToString();
+                    lastmodifieddate = Directory.GetLastWriteTime(GetDetailsPath(_tn, RootFolder)).ToString();
                 }
                 catch (Exception exp)
                 {
