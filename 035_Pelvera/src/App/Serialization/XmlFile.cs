@@ -18,13 +18,17 @@ namespace App.Serialization
             XmlSerializer s = null;
             try
             {
-                // Truncate empties an existing file before writing, and CreateNew makes a missing
-                // one, so no old bytes remain after a shorter document.
-                fs = new FileStream(FilePath, File.Exists(FilePath) ? FileMode.Truncate : FileMode.CreateNew);
+                // The document is written to a temporary file first and then swapped in, so a
+                // failed save leaves the existing file intact.
+                fs = new FileStream(FilePath + ".tmp", FileMode.Create);
                 s = new XmlSerializer(typeof(T));
                 s.Serialize(fs, Object);
                 fs.Flush();
                 fs.Close();
+                if (File.Exists(FilePath))
+                    File.Replace(FilePath + ".tmp", FilePath, null);
+                else
+                    File.Move(FilePath + ".tmp", FilePath);
             }
             catch (Exception ex)
             {
