@@ -25,13 +25,18 @@ Public Class XmlSerializationManager(Of T)
         Dim serializer As XmlSerializer = Nothing
 
         Try
-            ' An existing file is cut to zero length before serializing, so a failed write leaves
-            ' it short or empty.
-            stream = New FileStream(absoluteFilePath, CType(IIf(File.Exists(absoluteFilePath), FileMode.Truncate, FileMode.CreateNew), FileMode))
+            ' The document is written to a temporary file first and then swapped in, so a failed
+            ' save leaves the existing file intact.
+            stream = New FileStream(absoluteFilePath & ".tmp", FileMode.Create)
             serializer = New XmlSerializer(GetType(T))
             serializer.Serialize(stream, serializableObject)
             stream.Flush()
             stream.Close()
+            If File.Exists(absoluteFilePath) Then
+                File.Replace(absoluteFilePath & ".tmp", absoluteFilePath, Nothing)
+            Else
+                File.Move(absoluteFilePath & ".tmp", absoluteFilePath)
+            End If
         Catch ex As Exception
             Dim errLogger As IErrorLogWriter = ErrorLog.ActiveErrorLogWriter
             ' Errors are logged, not rethrown, so the caller cannot tell a failed save.
