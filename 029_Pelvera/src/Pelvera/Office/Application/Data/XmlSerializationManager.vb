@@ -18,14 +18,18 @@ Namespace Pelvera.Office.Application.Data
             Dim serializer As XmlSerializer = Nothing
 
             Try
-                ' Truncate empties an existing file so a shorter document leaves no old trailing
-                ' bytes. CreateNew fails if the file exists at open time, and that failure is
-                ' logged.
-                absoluteFileStream = New FileStream(absoluteFilePath, IIf(File.Exists(absoluteFilePath), FileMode.Truncate, FileMode.CreateNew))
+                ' The document is written to a temporary file first and then swapped in, so a
+                ' failed save leaves the existing file intact.
+                absoluteFileStream = New FileStream(absoluteFilePath & ".tmp", FileMode.Create)
                 serializer = New XmlSerializer(GetType(T))
                 serializer.Serialize(absoluteFileStream, serializableObject)
                 absoluteFileStream.Flush()
                 absoluteFileStream.Close()
+                If File.Exists(absoluteFilePath) Then
+                    File.Replace(absoluteFilePath & ".tmp", absoluteFilePath, Nothing)
+                Else
+                    File.Move(absoluteFilePath & ".tmp", absoluteFilePath)
+                End If
             Catch ex As Exception
                 ' The error is not rethrown, so the caller receives no exception.
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("XmlSerializationManager", "Serialize", absoluteFilePath, ex.Message)
