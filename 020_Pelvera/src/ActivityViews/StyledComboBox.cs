@@ -88,10 +88,10 @@ namespace ActivityViews {
         ComboBox combo = cbSender as ComboBox;
 
         if (combo.SelectedItem != null && combo.SelectedItem is ComboItem && !((ComboItem)combo.SelectedItem).Selectable) {
-          // Picking a heading jumps to the row below it, which raises this handler again; a
-          // heading in the last row gives an index past the end, and consecutive headings keep
-          // stepping down.
-          combo.SelectedIndex = ((ComboItem)combo.SelectedItem).Value + 1;
+          // Picking a heading jumps to the row below it, which raises this handler again, so
+          // consecutive headings keep stepping down; a heading in the last row clears the selection.
+          int next = ((ComboItem)combo.SelectedItem).Value + 1;
+          combo.SelectedIndex = next < combo.Items.Count ? next : -1;
         }
       };
     }
