@@ -53,7 +53,10 @@ namespace Pelvera.DocKIT
 
             foreach (DataRow rowProfiles in m_ProfilesTable.Rows)
             {
-                profiles.Add(rowProfiles["Name"].ToString());
+                if (rowProfiles.RowState != DataRowState.Deleted)
+                {
+                    profiles.Add(rowProfiles["Name"].ToString());
+                }
             }
             return profiles.AsReadOnly();
         }
