@@ -62,7 +62,7 @@ namespace Pelvera.DocKIT.Controls
 							textObj.Index = position;
 							// Names are matched case-insensitively. Names not in the list keep
 							// RTBText's default type.
-							if(m_HtmlElements.Contains(textObj.Text.ToUpperInvariant()))
+							if(m_HtmlElements.Contains(textObj.Text.Trim().ToUpperInvariant()))
 								textObj.Type = RTBCharacterType.Element;
 							RTBTextCollection.Add(textObj);
 						}
