@@ -123,7 +123,7 @@ namespace DocumentTools
             System.Text.Encoding encoding = System.Text.Encoding.ASCII;
             try
             {
-                using (System.IO.FileStream stream = new System.IO.FileStream(filePath, System.IO.FileMode.Open))
+                using (System.IO.FileStream stream = new System.IO.FileStream(filePath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite))
                 {
                     using (System.IO.StreamReader reader = new System.IO.StreamReader(stream, true))
                     {
