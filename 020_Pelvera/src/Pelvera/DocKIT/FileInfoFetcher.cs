@@ -86,7 +86,7 @@ namespace Pelvera.DocKIT
 
             try
             {
-                using (FileStream fileStrm = new FileStream(filePath, FileMode.Open, FileAccess.Read))
+                using (FileStream fileStrm = new FileStream(filePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
                 {
                     // Detection relies only on a byte order mark. A file without one reports the
                     // reader's default encoding, UTF-8, not ASCII.
