@@ -19,7 +19,7 @@ namespace  App.Serialization
             System.Text.Encoding _encoding = System.Text.Encoding.ASCII;
             try
             {
-                using (System.IO.FileStream _stream = new System.IO.FileStream(filePath, System.IO.FileMode.Open))
+                using (System.IO.FileStream _stream = new System.IO.FileStream(filePath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite))
                 {
                     using (System.IO.StreamReader _reader = new System.IO.StreamReader(_stream, true))
                     {
