@@ -44,6 +44,7 @@ Namespace Pelvera.Windows.Application.Logging
         Private _gatewaySignalName As String = String.Empty
         Private _logHeaders As ArrayList
         Private _logGateWay As Semaphore = Nothing
+        Private _gatewayHeld As Boolean
         Private errorStream As FileStream
         Private errorStreamWriter As StreamWriter
         Private currentTime As DateTime
@@ -356,9 +357,9 @@ Namespace Pelvera.Windows.Application.Logging
         Private Function CloseGatewayObjects() As Boolean
             Try
                 Try
-                    ' Release throws once the count is already at its maximum, so errors here are
-                    ' ignored before the handle is closed.
-                    If _enableSignaling AndAlso _logGateWay IsNot Nothing Then
+                    ' A failed release is ignored so that the handle is still closed.
+                    If _gatewayHeld AndAlso _logGateWay IsNot Nothing Then
+                        _gatewayHeld = False
                         _logGateWay.Release()
                     End If
                 Catch ex As Exception
@@ -385,7 +386,7 @@ Namespace Pelvera.Windows.Application.Logging
                 If _enableSignaling AndAlso _logGateWay IsNot Nothing Then
                     ' Blocks with no timeout until the current holder releases. If the wait fails,
                     ' the failure is ignored and the open continues.
-                    _logGateWay.WaitOne()
+                    _gatewayHeld = _logGateWay.WaitOne()
                 End If
             Catch ex As Exception
             End Try
@@ -439,8 +440,9 @@ Namespace Pelvera.Windows.Application.Logging
                     DirectCast(errorStream, IDisposable).Dispose()
                     errorStream = Nothing
                 End If
-                ' Always release the semaphore gateway object no matter a reader or writer.
-                If _enableSignaling AndAlso _logGateWay IsNot Nothing Then
+                ' Release the semaphore gateway object if this writer holds it.
+                If _gatewayHeld AndAlso _logGateWay IsNot Nothing Then
+                    _gatewayHeld = False
                     _logGateWay.Release()
                 End If
             Catch ex As Exception
