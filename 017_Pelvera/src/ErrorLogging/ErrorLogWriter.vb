@@ -28,6 +28,7 @@ Friend Class ErrorLogWriter
     Private msGatewaySignalName As String = String.Empty 'Signal name
     Private mLogHeaders As ArrayList 'Logging header list 
     Private mglobalsemaphore As Semaphore = Nothing
+    Private mbGlobalSemaphoreHeld As Boolean
     Private mfs As FileStream 'File stream pointing to the log file
     Private msw As StreamWriter 'Stream writer wrapping the file stream instance
     Private mdtLogDateTimeFormat As Date 'Date time format
@@ -405,9 +406,9 @@ Friend Class ErrorLogWriter
     Private Function ReleaseGlobalLock() As Boolean
         Try
             Try
-                ' Release on a semaphore already at its maximum count of 1 throws. That error is
-                ' ignored so the handle is still closed below.
-                If Me.mbEnableSignaling AndAlso Not Me.mglobalsemaphore Is Nothing Then
+                ' A failed release is ignored so the handle is still closed below.
+                If Me.mbGlobalSemaphoreHeld AndAlso Not Me.mglobalsemaphore Is Nothing Then
+                    Me.mbGlobalSemaphoreHeld = False
                     Me.mglobalsemaphore.Release()
                 End If
             Catch ex As Exception
@@ -436,7 +437,7 @@ Friend Class ErrorLogWriter
             ' released only when signaling is on. WaitOne has no timeout, so this blocks until the
             ' other holder releases. Errors are ignored, and the write goes ahead without waiting.
             If Me.mbEnableSignaling AndAlso Not Me.mglobalsemaphore Is Nothing Then
-                Me.mglobalsemaphore.WaitOne()
+                Me.mbGlobalSemaphoreHeld = Me.mglobalsemaphore.WaitOne()
             End If
         Catch ex As Exception
             'Never throw an exception for the globalsemaphore
@@ -481,9 +482,8 @@ Friend Class ErrorLogWriter
         Try
             If (Not Me.msw Is Nothing) Then
                 ' The writer is closed before the stream so its buffered text is flushed into the
-                ' file, and the semaphore is released only after both are closed. When no wait
-                ' preceded this call, the Release fails at the maximum count and the catch ignores
-                ' it.
+                ' file, and the semaphore is released only after both are closed, and only when
+                ' this writer holds it.
                 msw.Close()
                 msw.Dispose()
                 msw = Nothing
@@ -493,7 +493,8 @@ Friend Class ErrorLogWriter
                 Me.mfs.Dispose()
                 Me.mfs = Nothing
             End If
-            If Me.mbEnableSignaling AndAlso Not Me.mglobalsemaphore Is Nothing Then
+            If Me.mbGlobalSemaphoreHeld AndAlso Not Me.mglobalsemaphore Is Nothing Then
+                Me.mbGlobalSemaphoreHeld = False
                 Me.mglobalsemaphore.Release()
             End If
         Catch e As Exception
