@@ -13,7 +13,7 @@ Partial Class ProcessStatusDialog
             If Not (Me.Font Is Nothing) Then
                 Dim currentFont As System.Drawing.Font = Me.Font
                 Me.Font = Nothing
-                currentFont.Dispose()
+                If currentFont IsNot Me.Font Then currentFont.Dispose()
             End If
         End If
         MyBase.Dispose(disposing)
