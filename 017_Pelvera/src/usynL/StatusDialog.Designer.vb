@@ -10,7 +10,7 @@ Namespace usynL
                 Dim currentFont As System.Drawing.Font = Me.Font
                 If currentFont IsNot Nothing Then
                     Me.Font = Nothing
-                    currentFont.Dispose()
+                    If currentFont IsNot Me.Font Then currentFont.Dispose()
                     currentFont = Nothing
                 End If
             End If
