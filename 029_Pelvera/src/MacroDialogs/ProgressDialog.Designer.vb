@@ -11,7 +11,7 @@ Partial Class ProgressDialog
             If Not (Me.Font Is Nothing) Then
                 Dim font As System.Drawing.Font = Me.Font
                 Me.Font = Nothing
-                font.Dispose()
+                If font IsNot Me.Font Then font.Dispose()
                 font = Nothing
             End If
         End If
