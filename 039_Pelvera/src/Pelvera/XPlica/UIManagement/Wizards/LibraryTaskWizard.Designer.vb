@@ -11,9 +11,10 @@ Partial Class LibraryTaskWizard
                 components.Dispose()
             End If
 
-            If MyBase.Font IsNot Nothing Then
-                MyBase.Font.Dispose()
+            If disposing AndAlso MyBase.Font IsNot Nothing Then
+                Dim ownFont As Font = MyBase.Font
                 MyBase.Font = Nothing
+                If ownFont IsNot MyBase.Font Then ownFont.Dispose()
             End If
         Catch ex As System.Exception
 
