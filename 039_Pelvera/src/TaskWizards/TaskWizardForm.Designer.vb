@@ -11,11 +11,11 @@ Partial Class TaskWizardForm
                 components.Dispose()
             End If
             'CLEAN UP 
-            Dim temporaryfont As Font = Me.Font
+            Dim temporaryfont As Font = If(disposing, Me.Font, Nothing)
             If temporaryfont IsNot Nothing Then
-                temporaryfont.Dispose()
-                temporaryfont = Nothing
                 Me.Font = Nothing
+                If temporaryfont IsNot Me.Font Then temporaryfont.Dispose()
+                temporaryfont = Nothing
             End If
         Finally
             MyBase.Dispose(disposing)
