@@ -285,5 +285,19 @@ namespace ServerServices.Tests
             Assert.True((bool)log.Json["Hidden"]);
             Assert.Single(log.Items);
         }
+
+        [Fact]
+        public void SandboxWebPart_LogsABadItemIdOfASubsiteInThatSubsitesHiddenList()
+        {
+            // The page sits in the site collection's root web; the request names a subsite.
+            var subsite = "http://127.0.0.1:" + _host.Port + "/sites/test/team";
+            var team = SiteStore.EnsureWeb(subsite, "Team");
+            SiteStore.CreateList(team, "Tasks", 100);
+            Post(string.Join("&", subsite, "/sites/test/team/Lists/Tasks", "copied", "not-an-id", "/sites/test/team/Lists/Tasks", "1"));
+            var log = SiteStore.OpenWeb("127.0.0.1", "/sites/test/team").ListByTitle("XPlicaSolution");
+            Assert.NotNull(log);
+            Assert.True((bool)log.Json["Hidden"]);
+            Assert.Single(log.Items);
+        }
     }
 }
