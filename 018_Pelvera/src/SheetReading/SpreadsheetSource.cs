@@ -84,12 +84,12 @@ namespace SheetReading {
 		/// </summary>
 		/// <returns>True if it is populated successfully otherwise false</returns>
 		public bool Read() {
-			// Read returns true whenever LoadContentTable does not throw.
+			// Read returns the result that LoadContentTable reports.
 			if(isLoaded) {
 				return true;
 			}
-			SheetReader.LoadContentTable(this);
-			return true;
+			isLoaded = SheetReader.LoadContentTable(this);
+			return isLoaded;
 		}
 
 		/// <summary>

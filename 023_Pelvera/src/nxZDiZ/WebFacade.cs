@@ -188,7 +188,7 @@ namespace nxZDiZ
                         _MdRule.Metadata.FolderCreatedBy = _remoteEvent.MetadataSettings.FolderCreatedBy;
 
                         // File Modified By
-                        _MdRule.Metadata.ImportFolderModifiedBy = _remoteEvent.MetadataSettings.ImportFileModifiedBy;
+                        _MdRule.Metadata.ImportFolderModifiedBy = _remoteEvent.MetadataSettings.ImportFolderModifiedBy;
                         _MdRule.Metadata.FolderModifiedByOptions = _remoteEvent.MetadataSettings.FolderModifiedByOptions;
                         _MdRule.Metadata.FolderModifiedBy = _remoteEvent.MetadataSettings.FolderModifiedBy;
 
@@ -586,10 +586,10 @@ namespace nxZDiZ
 
                     if (_result == MetadataRuleValidationResult.Satisfied)
                     {
-                        // Under a satisfied rule, the item is imported only when one of the
-                        // ImportIfRuleSatisfied flags is set; otherwise _metadataColumnsUpdated
-                        // keeps its earlier value.
-                        if (_MdRule.UpdateRuleSettings.ImportIfRuleSatisfied || _MdRule.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        // Under a satisfied rule, the item is imported only when the
+                        // ImportIfRuleSatisfied flag matching the action is set; otherwise
+                        // _metadataColumnsUpdated keeps its earlier value.
+                        if ((_TemplateVersion == TemplateVersionSettings.SharePoint2013 && _ItemAction == ItemActionOptions.Delete) ? _MdRule.DeleteRuleSettings.ImportIfRuleSatisfied : _MdRule.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             _metadataColumnsUpdated = true;
                         }
@@ -750,7 +750,7 @@ namespace nxZDiZ
             }
             catch (System.Web.Services.Protocols.SoapException soapEx)
             {
-                _strErrMsg = soapEx.Detail.InnerText;
+                _strErrMsg = soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message;
                 boolVal = false;
             }
             catch (Exception ex)

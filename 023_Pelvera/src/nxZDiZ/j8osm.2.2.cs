@@ -301,7 +301,6 @@ namespace nxZDiZ
                         ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.xr(), a.y.amg(), ex.Message);
                     }
                 }
-                // Unlike the plain pass, the date kind is not reset to Utc here.
                 if (messages.Length == 0)
                 {
                     result = string.Empty;
@@ -315,6 +314,10 @@ namespace nxZDiZ
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog(a.y.xr(), a.y.amg(), ex.Message);
                 return string.Empty;
+            }
+            finally
+            {
+                gp.__na27997619b15ac1ef7a2eb7a(DateTimeKind.Utc);
             }
             return result;
         }
@@ -352,7 +355,7 @@ namespace nxZDiZ
                     // minDate is always MinValue here. Setting l1yHZ to it marks that no
                     // source-document date was read, and the write step further down depends on
                     // that.
-                    l1yHZ = minDate.ToUniversalTime();
+                    l1yHZ = minDate;
                     SystemDateUpdateOptions createdOption = gl.Metadata.FileCreatedDateOptions;
                     switch (createdOption)
                     {
@@ -623,9 +626,9 @@ namespace nxZDiZ
                                 parts[3] = modifiedSource;
                                 parts[4] = a.y.yt();
                                 modifiedError = string.Concat(parts);
-                                // A failure sets dl, not dm, so dm keeps whatever value it held
-                                // before.
-                                dl = DateTime.MinValue;
+                                // A failure clears dm, so no earlier value is written for this
+                                // item.
+                                dm = DateTime.MinValue;
                             }
                             break;
                         default:

@@ -129,11 +129,11 @@ namespace nxZDiZ
             }
             else if (dv != null)
             {
-                itg8QZ = jw(true);
                 fl.Metadata.FileContentApprovalStatus = dv.MetadataSettings.FileContentApprovalStatus;
                 fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
                 fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
                 fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
+                itg8QZ = jw(true);
             }
 
             // The status is resolved from settings only when jw found no error. Otherwise ff and
@@ -153,7 +153,7 @@ namespace nxZDiZ
                             // If the configured column is missing from the source table, an error
                             // naming the column is built instead of reading the row. A blank
                             // column name can therefore end up in the message.
-                            if (ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
                             {
                                 itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
@@ -187,7 +187,7 @@ namespace nxZDiZ
                             // If the comment column is missing or no row matched, fg keeps
                             // whatever the status switch set, which is an empty string in every
                             // branch that ran.
-                            if (rows != null && rows.Length != 0 && ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
                             {
                                 fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
                             }
@@ -253,9 +253,9 @@ namespace nxZDiZ
 
             if (hasLookupColumns)
             {
-                // Unlike the list-item overload, this call runs even when fe is null. It also
-                // overwrites LzuhVZ, which discards messages from the earlier steps.
-                LzuhVZ = jm(file, fe, out ea);
+                // Unlike the list-item overload, this call runs even when fe is null. Its result
+                // is merged into LzuhVZ, keeping messages from the earlier steps.
+                LzuhVZ = kp(LzuhVZ, jm(file, fe, out ea));
                 ubryP = ubryP || LzuhVZ != string.Empty;
             }
         }
@@ -367,8 +367,8 @@ namespace nxZDiZ
                 fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
                 fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
                 fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
-                // Here jw runs after dv's approval settings are copied into fl. In the file
-                // overload it runs before the copy, so jw sees the previous settings there.
+                // Here jw runs after dv's approval settings are copied into fl, as in the file
+                // overload.
                 itg8QZ = jw(true);
             }
 
@@ -387,7 +387,7 @@ namespace nxZDiZ
                     case ContentApprovalStatusOptions.MapFromColumn:
                         if (rows != null && rows.Length != 0)
                         {
-                            if (ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
+                            if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
                             {
                                 itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
@@ -413,7 +413,7 @@ namespace nxZDiZ
                             fg = "";
                             break;
                         case ApproverCommentOptions.MapFromColumn:
-                            if (rows != null && rows.Length != 0 && ooBIY.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
+                            if (rows != null && rows.Length != 0 && rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusComment))
                             {
                                 fg = rows[0][fl.Metadata.FileContentApprovalStatusComment].ToString();
                             }
@@ -592,9 +592,9 @@ namespace nxZDiZ
                     ruleResult = lh(out ruleMessage);
                     if (ruleResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        // A satisfied rule sets dy only if either setting imports on satisfaction.
-                        // Otherwise dy keeps its prior value.
-                        if (fl.UpdateRuleSettings.ImportIfRuleSatisfied || fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        // A satisfied rule sets dy only if the setting that matches the action
+                        // imports on satisfaction. Otherwise dy keeps its prior value.
+                        if ((ZLQ3L == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }
@@ -790,7 +790,7 @@ namespace nxZDiZ
                     ruleResult = lh(out ruleMessage);
                     if (ruleResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        if (fl.UpdateRuleSettings.ImportIfRuleSatisfied || fl.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        if ((ZLQ3L == u.º() && gc == ItemActionOptions.Delete) ? fl.DeleteRuleSettings.ImportIfRuleSatisfied : fl.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             dy = true;
                         }

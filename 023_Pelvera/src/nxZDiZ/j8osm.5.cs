@@ -99,10 +99,9 @@ namespace nxZDiZ
 					gn.Metadata.ImportFolderCreatedBy = hd.MetadataSettings.ImportFolderCreatedBy;
 					gn.Metadata.FolderCreatedByOptions = hd.MetadataSettings.FolderCreatedByOptions;
 					gn.Metadata.FolderCreatedBy = hd.MetadataSettings.FolderCreatedBy;
-					// The folder modified-by import flag is taken from the file setting
-					// ImportFileModifiedBy, not a folder one, so the folder setting has no effect
-					// on this path.
-					gn.Metadata.ImportFolderModifiedBy = hd.MetadataSettings.ImportFileModifiedBy;
+					// The folder modified-by import flag is taken from the folder setting
+					// ImportFolderModifiedBy.
+					gn.Metadata.ImportFolderModifiedBy = hd.MetadataSettings.ImportFolderModifiedBy;
 					gn.Metadata.FolderModifiedByOptions = hd.MetadataSettings.FolderModifiedByOptions;
 					gn.Metadata.FolderModifiedBy = hd.MetadataSettings.FolderModifiedBy;
 					mq(e);
@@ -182,11 +181,11 @@ namespace nxZDiZ
 						// A failure to resolve the status falls back to the alternate status from
 						// hd. Unless the alternate equals the value from adz, it is resolved the
 						// same way; hn marks that a fallback was used, so the message is kept as
-						// plain status text rather than being reported as a warning. hd is read
-						// here without a null check.
+						// plain status text rather than being reported as a warning. Without hd
+						// there is no alternate status, and the fallback branch is taken.
 						if (!string.IsNullOrEmpty(itg8QZ))
 						{
-							if (!string.Equals(hd.MetadataSettings.AlternateFolderContentApprovalStatus, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
+							if (hd != null && !string.Equals(hd.MetadataSettings.AlternateFolderContentApprovalStatus, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								itg8QZ = mv(hd.MetadataSettings.AlternateFolderContentApprovalStatus, true);
 								if (string.IsNullOrEmpty(itg8QZ))
@@ -360,7 +359,7 @@ namespace nxZDiZ
 					metadataRuleValidationResult = kr(out text);
 					if (metadataRuleValidationResult == MetadataRuleValidationResult.Satisfied)
 					{
-						if (gn.UpdateRuleSettings.ImportIfRuleSatisfied || gn.DeleteRuleSettings.ImportIfRuleSatisfied)
+						if ((ZLQ3L == b.y.Ћ() && gz == ItemActionOptions.Delete) ? gn.DeleteRuleSettings.ImportIfRuleSatisfied : gn.UpdateRuleSettings.ImportIfRuleSatisfied)
 						{
 							hf = true;
 						}

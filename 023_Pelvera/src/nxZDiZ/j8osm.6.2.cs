@@ -491,8 +491,7 @@ namespace nxZDiZ {
                         {
                             // After a failed conversion the user template is loaded again for each
                             // field. The raw value is looked up case-insensitively. With no match,
-                            // an empty string is retried, which clears the error only if jn
-                            // accepts empty.
+                            // nothing is retried and the error stands.
                             this.dx = Pelvera.DocKIT.Controls.PermissionsMappingSettings.__n7c6805c69d6f2747d1d935f8(this.fl.Lookup.UserTemplateName, true, false);
                             if ((this.dx != null))
                             {
@@ -506,7 +505,10 @@ namespace nxZDiZ {
                                         break;
                                     }
                                 }
-                                error = this.jn(item, field, mappedUser, out fieldValue);
+                                if ((string.IsNullOrEmpty(mappedUser) == false))
+                                {
+                                    error = this.jn(item, field, mappedUser, out fieldValue);
+                                }
                             }
                         }
                         if ((string.IsNullOrEmpty(error) == false))
@@ -764,7 +766,10 @@ namespace nxZDiZ {
                                     break;
                                 }
                             }
-                            error = this.jn(item, field, mappedUser, out fieldValue);
+                            if ((string.IsNullOrEmpty(mappedUser) == false))
+                            {
+                                error = this.jn(item, field, mappedUser, out fieldValue);
+                            }
                         }
                         if ((string.IsNullOrEmpty(error) == false))
                         {
@@ -987,9 +992,9 @@ namespace nxZDiZ {
                                 if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
                                     this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldName);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
                                     this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldName);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.ain(), contentTypeName);
@@ -1007,9 +1012,9 @@ namespace nxZDiZ {
                                 if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
                                     this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldName);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
                                     this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
-                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldName);
+                                    file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
                                     break;
                                 }
                                 message = string.Format(u.aio(), contentTypeName);

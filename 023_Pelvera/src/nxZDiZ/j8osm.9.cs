@@ -60,14 +60,19 @@ namespace nxZDiZ
                         List<DeleteRules> deleteRules = this.fl.deleteRules;
 
                         // A null or empty rule list leaves the filter for that action unset.
+                        // When both are present, the update result is kept and combined with
+                        // the delete one.
+                        bool gfUpdate = true;
                         if (updateRules != null && updateRules.Count > 0)
                         {
                             this.BuildUpdateRuleFilter(updateRules);
+                            gfUpdate = this.gf;
                         }
 
                         if (deleteRules != null && deleteRules.Count > 0)
                         {
                             this.BuildDeleteRuleFilter(deleteRules);
+                            this.gf = this.gf && gfUpdate;
                         }
                     }
                     catch (Exception ex)
@@ -153,8 +158,8 @@ namespace nxZDiZ
             {
                 StringBuilder filter = new StringBuilder();
                 // This resets the same gf that BuildUpdateRuleFilter sets.
-                // InitializeImportConditionTable calls the delete builder second, so when delete
-                // rules exist their result is the one that stays.
+                // InitializeImportConditionTable calls the delete builder second and combines
+                // its result with the update one.
                 this.gf = true;
                 foreach (DeleteRules deleteRules in rules)
                 {
@@ -198,12 +203,12 @@ namespace nxZDiZ
                     {
                         if (field.q4CKF() && field.d6vDpZ() != u.xn() && !this.XDP31.Columns.Contains(field.d6vDpZ() + u.xp()))
                         {
-                            // The column type follows the field type: DateTime, Number (int),
+                            // The column type follows the field type: DateTime, Number (double),
                             // Currency (double), and string for all other types.
                             if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
                                 this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(DateTime)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
-                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(int)));
+                                this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
                             else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
                                 this.XDP31.Columns.Add(new DataColumn(field.d6vDpZ() + u.xp(), typeof(double)));
                             else
@@ -277,7 +282,7 @@ namespace nxZDiZ
                                             // wrapped value.
                                             rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to()) + u.zt();
                                         }
-                                        else if (DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
+                                        else if (field.__nb0abfb095c5eae6afe17cf63() == u.xo() && DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
                                         {
                                             rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.zu() + dateTime.ToString(u.yd()) + u.xh();
                                         }
@@ -701,11 +706,10 @@ namespace nxZDiZ
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                 {
-                                    // The value is parsed as double and then rounded to int.
-                                    // Convert.ToInt32 rounds halves to even, so 2.5 gives 2 and
-                                    // 3.5 gives 4. An empty value stores 0.
+                                    // The value is parsed as double, so a fractional part is
+                                    // kept. An empty value stores 0.
                                     if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = Convert.ToInt32(double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString()));
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
                                     else
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
                                 }
@@ -782,10 +786,9 @@ namespace nxZDiZ
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                 {
-                                    // Same rounding rule: the value is parsed as double, then
-                                    // rounded half to even into int.
+                                    // Same rule: the value is parsed as double.
                                     if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = Convert.ToInt32(double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString()));
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
                                     else
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
                                 }

@@ -59,18 +59,26 @@ namespace Pelvera.DocKIT
                 LoadRow();
                 m_FieldName = "CreatedThroughReimportFeature";
 
-                // Missing row or empty cell reads as false. Only a non-null cell overwrites the
-                // backing field, so the getter can replace a value set earlier through the setter.
+                // Missing row or empty cell reads as the backing field. Only a non-null cell overwrites the
+                // backing field, and the setter keeps that cell in step with the value it sets.
                 if (m_DetailsRow == null || System.DBNull.Value.Equals(m_DetailsRow[m_FieldName]))
                 {
-                    return false;
+                    return _createdThroughReimportFeature;
                 }
 
                 _createdThroughReimportFeature = Convert.ToBoolean(m_DetailsRow[m_FieldName]);
 
                 return _createdThroughReimportFeature;
             }
-            set { _createdThroughReimportFeature = value; }
+            set
+            {
+                _createdThroughReimportFeature = value;
+                LoadRow();
+                if (m_DetailsRow != null)
+                {
+                    m_DetailsRow["CreatedThroughReimportFeature"] = value;
+                }
+            }
         }
         [XmlAttribute]
         public string SourceTaskName
@@ -102,9 +110,8 @@ namespace Pelvera.DocKIT
                 try
                 {
                     // The path given here is the Details.XML file itself, not its folder, and it
-                    // is always built under the shared tasks folder. It ignores TaskSettingsPath,
-                    // so a task saved elsewhere reports "Nil" or a wrong date.
-                    _temp = Directory.GetCreationTime(GetTaskSettingsFile(this.m_TaskName)).ToString();
+                    // follows a custom TaskSettingsPath when one is set.
+                    _temp = Directory.GetCreationTime(TaskSettingsFile).ToString();
                 }
                 catch (Exception ex)
                 {
@@ -124,7 +131,7 @@ namespace Pelvera.DocKIT
                 string _temp;
                 try
                 {
-                    _temp = Directory.GetLastWriteTime(GetTaskSettingsFile(this.m_TaskName)).ToString();
+                    _temp = Directory.GetLastWriteTime(TaskSettingsFile).ToString();
                 }
                 catch (Exception ex)
                 {
@@ -329,6 +336,7 @@ namespace Pelvera.DocKIT
                 catch (Exception ex)
                 {
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskBase", "Save", ex.Message);
+                    return false;
                 }
                 finally
                 {
@@ -345,9 +353,9 @@ namespace Pelvera.DocKIT
             catch (Exception ex)
             {
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("TaskBase", "Save", ex.Message);
+                return false;
             }
-            // Always returns true. Failures are only logged, so callers cannot detect a failed
-            // save from this value.
+            // Returns false when a failure was logged, true otherwise.
             return true;
         }
 
@@ -432,9 +440,8 @@ namespace Pelvera.DocKIT
 
         public static string GetTaskHistoryFile(string taskName)
         {
-            // The task name and "TaskHistory.XML" are joined with no separator, e.g.
-            // "C:\History\AlphaTaskHistory.XML".
-            return Path.Combine(TaskManager.TaskHistoryFolderPath, taskName) + "TaskHistory.XML";
+            // The history file sits in a folder named after the task.
+            return Path.Combine(TaskManager.TaskHistoryFolderPath, taskName) + "\\TaskHistory.XML";
         }
 
         private void PrepareTaskHistory()

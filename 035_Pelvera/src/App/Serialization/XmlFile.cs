@@ -18,19 +18,24 @@ namespace App.Serialization
             XmlSerializer s = null;
             try
             {
-                // Truncate empties an existing file before writing, and CreateNew makes a missing
-                // one, so no old bytes remain after a shorter document.
-                fs = new FileStream(FilePath, File.Exists(FilePath) ? FileMode.Truncate : FileMode.CreateNew);
+                // The document is written to a temporary file first and then swapped in, so a
+                // failed save leaves the existing file intact.
+                fs = new FileStream(FilePath + ".tmp", FileMode.Create);
                 s = new XmlSerializer(typeof(T));
                 s.Serialize(fs, Object);
                 fs.Flush();
                 fs.Close();
+                if (File.Exists(FilePath))
+                    File.Replace(FilePath + ".tmp", FilePath, null);
+                else
+                    File.Move(FilePath + ".tmp", FilePath);
             }
             catch (Exception ex)
             {
-                // Failures are logged and swallowed, so callers get no signal that the file was
+                // Failures are logged and rethrown, so callers learn that the file was
                 // not written.
                 LogManager.GetInstance().WriteToLog("XmlSerializationManager", "Serialize", FilePath, ex.Message);
+                throw;
             }
             finally
             {

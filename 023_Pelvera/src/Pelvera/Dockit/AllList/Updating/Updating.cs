@@ -72,9 +72,8 @@ namespace Pelvera.DocKIT.AllList.Updating
 
                             folder = currentSite.GetFolder(processedPath);
 
-                            // A failure on one segment is logged and does not clear process. The
-                            // loop goes on with the next segment, and the method can still report
-                            // success.
+                            // A failure on one segment is logged and clears process. The loop
+                            // then stops, and the method reports failure.
                             try
                             {
                                 if (!folder.Exists())
@@ -84,6 +83,8 @@ namespace Pelvera.DocKIT.AllList.Updating
                             }
                             catch (Exception exception)
                             {
+                                process = false;
+
                                 Logger.GetLog().WriteToLog(
                                     Constants.OperationProcessFolder,
                                     Constants.ProcessingError,
@@ -721,9 +722,9 @@ namespace Pelvera.DocKIT.AllList.Updating
                     ruleValidationResult = ValidateMetadataRule(out messageText);
                     if (ruleValidationResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        // Either setting enables the item when the rule is satisfied, whatever the
-                        // action is.
-                        if (itemInfo.UpdateRuleSettings.ImportIfRuleSatisfied || itemInfo.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        // The setting that matches the action, as in the not-satisfied branch,
+                        // decides whether a satisfied rule enables the item.
+                        if ((taskType == Constants.TaskTypeUpdate && actionOption == ItemActionOptions.Delete) ? itemInfo.DeleteRuleSettings.ImportIfRuleSatisfied : itemInfo.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             currentItemCanBeUpdated = true;
                         }

@@ -160,6 +160,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 {
                                     strResult = _destinationList.GetUserManager().GetUserID(userMappingValue, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ID, ref _createdByErrorCode);
                                     intUserID = Convert.ToInt32(strResult);
+                                    if (intUserID > 0)
+                                    {
+                                        strErrorMessage = string.Empty;
+                                    }
                                 }
 
                                 // When no mapping entry matched, intUserID still holds the earlier
@@ -170,8 +174,8 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 }
                             }
                             // The domain mapping runs whenever a message is still set and no
-                            // alternate was used. The user mapping never clears strErrorMessage,
-                            // so this step runs after it either way.
+                            // alternate was used. The user mapping clears strErrorMessage when it
+                            // resolves a user, and this step then does not run.
                             if (string.IsNullOrEmpty(strErrorMessage) == false && _isAlternateValueUsed == false)
                             {
                                 permissionsMappingSettings = PermissionsMappingSettings.Load(_importSettings.Lookup.DomainTemplateName, false, true);
@@ -216,6 +220,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 {
                                     strResult = _destinationList.GetUserManager().GetUserID(userMappingValue, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ID, ref _createdByErrorCode);
                                     intUserID = Convert.ToInt32(strResult);
+                                    if (intUserID > 0)
+                                    {
+                                        strErrorMessage = string.Empty;
+                                    }
                                 }
 
                                 if (intUserID <= 0)
@@ -246,7 +254,7 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                     if (e.GetContext().IsBatchExecution())
                     {
                         ListFieldInfo property = _destinationList.GetFields().GetItem(StringResources.Current.CreatedByFieldName());
-                        if (string.IsNullOrEmpty(strErrorMessage) && intUserID >= 0 || intUserID >= 0)
+                        if (string.IsNullOrEmpty(strErrorMessage) && intUserID > 0 || intUserID > 0)
                         {
                             e.SetFieldValue(property, strResult);
                         }
@@ -380,6 +388,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 {
                                     strModifiedByResult = _destinationList.GetUserManager().GetUserID(userMappingValue, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ID, ref _modifiedByErrorCode);
                                     intUserID = Convert.ToInt32(strModifiedByResult);
+                                    if (intUserID > 0)
+                                    {
+                                        strErrorMessage = string.Empty;
+                                    }
                                 }
 
                                 if (intUserID <= 0)
@@ -423,6 +435,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                                 {
                                     strModifiedByResult = _destinationList.GetUserManager().GetUserID(userMappingValue, Pelvera.SharePoint.Remoting.RequestManagement.UserIDQueryType.ID, ref _modifiedByErrorCode);
                                     intUserID = Convert.ToInt32(strModifiedByResult);
+                                    if (intUserID > 0)
+                                    {
+                                        strErrorMessage = string.Empty;
+                                    }
                                 }
 
                                 if (intUserID <= 0)
@@ -511,11 +527,10 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
 
                             SetContentTypeSource(strContentTypeVal, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Function);
                             strFCTValue = FindContentType(e, strContentTypeVal, isFolder);
-                            // The format is applied even when FindContentType succeeded. As a
-                            // result, strFCTValue is empty only if the format itself yields an
-                            // empty string, and a non-empty result enters the alternate and error
-                            // handling below.
-                            strFCTValue =
+                            // A failure message is formatted together with errorMessage before it
+                            // enters the alternate and error handling below.
+                            if (!string.IsNullOrEmpty(strFCTValue))
+                                strFCTValue =
                                     string.Format(StringResources.Current.FunctionResultFormat(),
                                    strFCTValue, errorMessage);
                             break;
@@ -602,7 +617,8 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
                         case MetadataContentTypeOptions.Function:
                             strContentTypeVal = EvaluateFunction(_importSettings.Metadata.FileContentType, _lookupFileData, out errorMessage);
                             strFCTValue = FindContentType(e, strContentTypeVal, isFolder);
-                            strFCTValue =
+                            if (!string.IsNullOrEmpty(strFCTValue))
+                                strFCTValue =
                                     string.Format(StringResources.Current.FunctionResultFormat(),
                                    strFCTValue, errorMessage);
                             break;
@@ -664,9 +680,11 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
             }
             catch (Exception ex)
             {
-                // Exceptions are logged and swallowed. The flags keep the values they held at that
-                // point, so a failure part-way through may leave the item unflagged.
+                // Exceptions are logged, and the item is flagged with the exception message as a
+                // content type error.
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(StringResources.Current.LogSourceForm(), StringResources.Current.VerifyContentTypeError(), ex.Message);
+                strFCTValue = FormatError(StringResources.Current.ContentTypeLabel(), ex.Message);
+                _isValidationErrorInCT = true;
             }
         }
         /// <summary>
@@ -791,7 +809,7 @@ namespace Pelvera.DocKIT.AllList.Updating.ExcelLookupSchedule
             catch (System.Web.Services.Protocols.SoapException ex)
             {
                 // SOAP faults carry their text in Detail, so that text is used instead of Message.
-                strErrorMessage = ex.Detail.InnerText;
+                strErrorMessage = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 isExist = false;
             }
             catch (System.Exception ex)

@@ -152,6 +152,10 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
             : base(login, userID)
         {
             _updateItems = null;
+            ErrorNumbers.Add(-700);
+            ErrorNumbers.Add(-702);
+            ErrorNumbers.Add(-703);
+            ErrorNumbers.Add(-704);
 
             SetFilePath(settingsFile);
         }
@@ -272,7 +276,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
             // When paginating, the full read is skipped so that rows can be loaded a page at a
             // time elsewhere. For an option value not handled above, _updateItems is still null at
             // this point.
-            if (!this.Paginate) this._updateItems.Read();
+            if (!this.Paginate && this._updateItems != null) this._updateItems.Read();
 
         }
 

@@ -158,7 +158,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             // matched row the previous status and comment stay as they are.
                             if (foundRows != null && foundRows.Length != 0)
                             {
-                                if (_metadataTable.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
+                                if (foundRows[0].Table.Columns.Contains(_taskSettings.Metadata.FileContentApprovalStatusColumnName))
                                 {
                                     _contentApprovalStatusErrorDescription =
                                             SetContentApprovalStatus(foundRows[0][
@@ -192,7 +192,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             case MetadataApproverCommentOptions.UseMetadata:
                                 // If the comment column is absent or no row matched, the comment
                                 // keeps its earlier value, which was cleared above.
-                                if ((foundRows != null) && (foundRows.Length > 0) && (_metadataTable.Columns.Contains(
+                                if ((foundRows != null) && (foundRows.Length > 0) && (foundRows[0].Table.Columns.Contains(
                                     _taskSettings.Metadata.FileContentApprovalStatusComment)))
                                 {
                                     _contentApprovalStatusComment =
@@ -211,7 +211,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     {
 
                         if (
-                                ! (String.Equals(_mappingSettings.MetadataSettings.AlternateFileContentApprovalStatus, ContentApprovalStatus.None.ToString(), StringComparison.InvariantCultureIgnoreCase))) 
+                                _mappingSettings != null && ! (String.Equals(_mappingSettings.MetadataSettings.AlternateFileContentApprovalStatus, ContentApprovalStatus.None.ToString(), StringComparison.InvariantCultureIgnoreCase))) 
                         {
                             _contentApprovalStatusErrorDescription =
                                         SetContentApprovalStatus(_mappingSettings.MetadataSettings.AlternateFileContentApprovalStatus, false);
@@ -420,10 +420,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     validationResult = ValidateMetadataRule(out invalidityReason);
                     if (validationResult == MetadataRuleValidationResult.Satisfied)
                     {
-                        // A satisfied rule allows the action only when the update or delete
-                        // setting says "act if satisfied".
-                        if (_taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied ||
-                                _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied)
+                        // A satisfied rule allows the action only when the matching update or
+                        // delete setting says "act if satisfied".
+                        if ((_taskType == TaskKnowing.HTML && _action == ItemActionOptions.Delete) ?
+                                _taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied :
+                                _taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied)
                         {
                             _doesRuleAllowToImport = true;
                         }
@@ -628,10 +629,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 else
                                 {
                                     // Any path that is not an existing folder is treated as a
-                                    // file. A missing file makes FileInfo.Length throw, which
-                                    // leaves the loop through the outer catch.
+                                    // file. A missing file adds no size and is reported by
+                                    // AddAttachment.
                                     fileInfo = new FileInfo(fileOrFolderPath);
-                                    _totalSize = _totalSize + fileInfo.Length;
+                                    _totalSize = _totalSize + (fileInfo.Exists ? fileInfo.Length : 0);
                                     returnErrorMessage = AddAttachment(item, fileInfo);
                                     if (string.IsNullOrEmpty(returnErrorMessage))
                                     {
@@ -676,8 +677,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
 
         /// <summary>
-        /// Attaches the files directly inside folderPath. errorMessage is empty on full success, or
-        /// holds one line per failed file.
+        /// Attaches the files inside folderPath and its subfolders. errorMessage is empty on full
+        /// success, or holds one line per failed file.
         /// </summary>
         private void AddAttachmentFolder(AllListManager.ListItem item, string folderPath, out string errorMessage)
         {
@@ -687,7 +688,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             StringBuilder errorString = new StringBuilder();
             try
             {
-                filePaths = System.IO.Directory.GetFiles(folderPath);
+                filePaths = System.IO.Directory.GetFiles(folderPath, "*", SearchOption.AllDirectories);
                 errorMessage = string.Empty;
                 if (filePaths != null && filePaths.Length != 0)
                 {
@@ -841,7 +842,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             catch (SoapException ex)
             {
                 // SOAP faults carry their message in the detail element, not in Message.
-                message = ex.Detail.InnerText;
+                message = ex.Detail != null ? ex.Detail.InnerText : ex.Message;
                 result = false;
             }
             catch (Exception ex)

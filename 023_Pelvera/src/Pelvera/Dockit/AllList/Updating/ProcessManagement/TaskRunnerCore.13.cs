@@ -74,16 +74,17 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     result = Resources.LookupColumn + _taskSettings.Metadata.FileCreatedBy + Resources.DoesNotExistInLookupFile;
                                 }
 
-                                // This lookup runs even when the column is missing, using the name
-                                // left from earlier. If that lookup fails, the missing-column
-                                // message is replaced by the user-ID message.
-                                _fileCreatedById = _destinationList.GetUserID(_fileCreatedBy, UserIDQueryType.SharePointRemotingUserName, out _fileCreatedByLoginName);
-
-                                Id = Convert.ToInt32(_fileCreatedById);
-
-                                if (Id <= 0)
+                                // The lookup runs only when the column is there.
+                                if (string.IsNullOrEmpty(result))
                                 {
-                                    result = Resources.DestinationFileCreatedUserID + StringFormat.Quotes(_fileCreatedBy);
+                                    _fileCreatedById = _destinationList.GetUserID(_fileCreatedBy, UserIDQueryType.SharePointRemotingUserName, out _fileCreatedByLoginName);
+
+                                    Id = Convert.ToInt32(_fileCreatedById);
+
+                                    if (Id <= 0)
+                                    {
+                                        result = Resources.DestinationFileCreatedUserID + StringFormat.Quotes(_fileCreatedBy);
+                                    }
                                 }
                             }
                             break;
@@ -136,10 +137,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     result = Resources.AlternateUserName + _userName + Resources.IsValid;
                                 }
 
-                                // A successful mapping here does not clear result. So the domain
-                                // mapping below still runs and may replace _fileCreatedById, and
-                                // the final error text is still recorded even when a mapping
-                                // resolved the user.
+                                // A successful mapping clears result, so the domain mapping below
+                                // does not run and no error text is recorded.
                                 if (!string.IsNullOrEmpty(result) && !_haswarning)
                                 {
                                     _permissionMappingSettings = PermissionsMappingSettings.CreateInstance(_taskSettings.Lookup.UserTemplateName, true, false, false);
@@ -158,6 +157,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     {
                                         _fileCreatedById = _destinationList.GetUserID(strUserName, UserIDQueryType.SharePointRemotingUserName, out _fileCreatedByLoginName);
                                         Id = Convert.ToInt32(_fileCreatedById);
+                                        if (Id > 0)
+                                        {
+                                            result = string.Empty;
+                                        }
                                     }
                                     if (Id <= 0)
                                     {
@@ -209,6 +212,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     {
                                         _fileCreatedById = _destinationList.GetUserID(strUserName, UserIDQueryType.SharePointRemotingUserName, out _fileCreatedByLoginName);
                                         Id = Convert.ToInt32(_fileCreatedById);
+                                        if (Id > 0)
+                                        {
+                                            result = string.Empty;
+                                        }
                                     }
                                     if (Id <= 0)
                                     {
@@ -238,11 +245,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     {
                         ImportField fileCreatedBy = _destinationList.GetFieldInfoByName(Constants._FileCreatedBy);
 
-                        // Both halves of this condition reduce to Id >= 0, so the value is written
-                        // whenever the lookup did not return a negative ID. That includes Id 0
-                        // when no lookup ran, for example with DoNotUpdate or no metadata row, and
-                        // then _fileCreatedById still holds whatever the previous item left in it.
-                        if ((string.IsNullOrEmpty(result) && ((Id >= 0))) || Id >= 0)
+                        // Both halves of this condition reduce to Id > 0, so the value is written
+                        // only when a lookup resolved a positive ID. An unresolved or skipped
+                        // created-by, for example with DoNotUpdate or no metadata row, is never
+                        // written.
+                        if ((string.IsNullOrEmpty(result) && ((Id > 0))) || Id > 0)
                         {
                             item.AssignValue(fileCreatedBy, _fileCreatedById);
                         }
@@ -301,12 +308,15 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     result = Resources.LookupColumn + _taskSettings.Metadata.FileModifiedBy + Resources.DoesNotExistInLookupFile;
                                 }
 
-                                _fileModifiedById = _destinationList.GetUserID(_fileModifiedBy, UserIDQueryType.SharePointRemotingUserName, out _fileModifiedByLoginName);
-                                Id = Convert.ToInt32(_fileModifiedById);
-
-                                if (Id <= 0)
+                                if (string.IsNullOrEmpty(result))
                                 {
-                                    result = Resources.FileModifiedUserID + StringFormat.Quotes(_fileModifiedBy);
+                                    _fileModifiedById = _destinationList.GetUserID(_fileModifiedBy, UserIDQueryType.SharePointRemotingUserName, out _fileModifiedByLoginName);
+                                    Id = Convert.ToInt32(_fileModifiedById);
+
+                                    if (Id <= 0)
+                                    {
+                                        result = Resources.FileModifiedUserID + StringFormat.Quotes(_fileModifiedBy);
+                                    }
                                 }
                             }
                             break;
@@ -363,8 +373,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     result = Resources.AlternateUserName + _userName + Resources.IsValidModifiedByLabel;
                                 }
 
-                                // A mapping success does not clear result, so the domain mapping
-                                // still runs after a user-mapping match.
+                                // A mapping success clears result, so the domain mapping does not
+                                // run after a user-mapping match.
                                 if (!string.IsNullOrEmpty(result) && !_haswarning)
                                 {
                                     _permissionMappingSettings = PermissionsMappingSettings.CreateInstance(_taskSettings.Lookup.UserTemplateName, true, false, false);
@@ -383,6 +393,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     {
                                         _fileModifiedById = _destinationList.GetUserID(strUserName, UserIDQueryType.SharePointRemotingUserName, out _fileModifiedByLoginName);
                                         Id = Convert.ToInt32(_fileModifiedById);
+                                        if (Id > 0)
+                                        {
+                                            result = string.Empty;
+                                        }
                                     }
                                     if (Id <= 0)
                                     {
@@ -423,6 +437,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                     {
                                         _fileModifiedById = _destinationList.GetUserID(strUserName, UserIDQueryType.SharePointRemotingUserName, out _fileModifiedByLoginName);
                                         Id = Convert.ToInt32(_fileModifiedById);
+                                        if (Id > 0)
+                                        {
+                                            result = string.Empty;
+                                        }
                                     }
                                     if (Id <= 0)
                                     {
@@ -500,11 +518,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             AddContentTypeInUsedList(contentTypeId, ContentTypeSource.Function);
 
                             _contentTypeErrorDescription = SetContentType(item, contentTypeId, isFolderItem);
-                            // The description is always rebuilt through this format, whether or
-                            // not SetContentType reported an error. Whether the later empty-check
-                            // sees text therefore depends on what the ErrorLabel resource
-                            // produces.
-                            _contentTypeErrorDescription = string.Format(Resources.ErrorLabel, _contentTypeErrorDescription, _FunctionerrorMessage);
+                            // Only an error from SetContentType is rebuilt through this format,
+                            // so a content type that was set leaves the description empty.
+                            if (!string.IsNullOrEmpty(_contentTypeErrorDescription))
+                                _contentTypeErrorDescription = string.Format(Resources.ErrorLabel, _contentTypeErrorDescription, _FunctionerrorMessage);
                             break;
 
                         case MetadataContentTypeOptions.Metadata:
@@ -589,7 +606,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         case MetadataContentTypeOptions.Function:
                             string value = Evaluate(_taskSettings.Metadata.FileContentType, _metadataRow, out _FunctionerrorMessage);
                             _contentTypeErrorDescription = SetContentType(item, value, isFolderItem);
-                            _contentTypeErrorDescription = string.Format(Resources.ErrorLabel, _contentTypeErrorDescription, _FunctionerrorMessage);
+                            if (!string.IsNullOrEmpty(_contentTypeErrorDescription))
+                                _contentTypeErrorDescription = string.Format(Resources.ErrorLabel, _contentTypeErrorDescription, _FunctionerrorMessage);
                             break;
 
                         case MetadataContentTypeOptions.Metadata:
@@ -731,7 +749,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             {
                 // The SOAP fault detail carries the server's message, which is more specific than
                 // the exception text.
-                exceptionMessage = soapEx.Detail.InnerText;
+                exceptionMessage = soapEx.Detail != null ? soapEx.Detail.InnerText : soapEx.Message;
                 actionSuccess = false;
             }
             catch (Exception Ex)

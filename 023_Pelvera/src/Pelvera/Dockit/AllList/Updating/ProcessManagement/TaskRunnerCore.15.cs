@@ -216,6 +216,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 if (_folderCreatedById != null)
                                 {
                                     result = Convert.ToInt32(_folderCreatedById);
+                                    if (result > 0)
+                                    {
+                                        errorMessage = string.Empty;
+                                    }
                                 }
                             }
                             if (result <= 0)
@@ -277,6 +281,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 if (_folderCreatedById != null)
                                 {
                                     result = Convert.ToInt32(_folderCreatedById);
+                                    if (result > 0)
+                                    {
+                                        errorMessage = string.Empty;
+                                    }
                                 }
                             }
                             if (result <= 0)
@@ -300,13 +308,13 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         }
                     }
                     // The created-by field is written only for a valid folder, and only when
-                    // result is not negative.
+                    // a lookup resolved a user id.
                     if (targetFolder.IsValid())
                     {
                         Field createdByField = _destinationList.Fields.Load(i.fc());
-                        if ((string.IsNullOrEmpty(errorMessage) && result >= 0) || result >= 0)
+                        if (result > 0)
                         {
-                            targetFolder.Properties.AddPropertyValue(createdByField, _fileCreatedById);
+                            targetFolder.Properties.AddPropertyValue(createdByField, _folderCreatedById);
                         }
                     }
                 }
@@ -422,7 +430,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     modifiedByValue = _folderModifiedBy;
                     if (!string.IsNullOrEmpty(errorMessage) && (_mappingSettings != null) && _taskType == i.қ())
                     {
-                        if (!string.Equals(_mappingSettings.MetadataSettings.AlternateFileModifiedBy, i.і(), StringComparison.InvariantCultureIgnoreCase))
+                        if (!string.Equals(_mappingSettings.MetadataSettings.AlternateFolderModifiedBy, i.і(), StringComparison.InvariantCultureIgnoreCase))
                         {
 
                             if (_haveMappeduser)
@@ -492,6 +500,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             if (_folderModifiedById != null)
                             {
                                 result = Convert.ToInt32(_folderModifiedById);
+                                if (result > 0)
+                                {
+                                    errorMessage = string.Empty;
+                                }
                             }
                             if (result <= 0)
                             {
@@ -543,6 +555,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             if (_folderModifiedById != null)
                             {
                                 result = Convert.ToInt32(_folderModifiedById);
+                                if (result > 0)
+                                {
+                                    errorMessage = string.Empty;
+                                }
                             }
                             if (result <= 0)
                             {
@@ -556,9 +572,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     {
                         Field modifiedByField = _destinationList.Fields.Load(i.fd());
 
-                        if ((string.IsNullOrEmpty(errorMessage) && result >= 0) || result >= 0)
+                        if (result > 0)
                         {
-                            targetFolder.Properties.AddPropertyValue(modifiedByField, _fileModifiedById);
+                            targetFolder.Properties.AddPropertyValue(modifiedByField, _folderModifiedById);
                         }
                     }
                     // A warning stores the bare message and returns without setting
@@ -624,7 +640,8 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         contentTypeName = Evaluate(_taskSettings.Metadata.FolderContentType, _metadataRow, out _FunctionerrorMessage);
                         AddContentTypeInUsedList(contentTypeName, ContentTypeSource.Function);
                         _contentTypeErrorDescription = SetContentType(targetFolder, contentTypeName);
-                        _contentTypeErrorDescription = string.Format(i.mq(), _contentTypeErrorDescription, _FunctionerrorMessage);
+                        if (!string.IsNullOrEmpty(_contentTypeErrorDescription))
+                            _contentTypeErrorDescription = string.Format(i.mq(), _contentTypeErrorDescription, _FunctionerrorMessage);
                         break;
 
                     case MetadataContentTypeOptions.LookupField:

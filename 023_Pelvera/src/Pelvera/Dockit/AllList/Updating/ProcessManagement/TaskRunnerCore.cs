@@ -193,14 +193,18 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         List<DeleteRules> _deleteRules = _taskSettings.deleteRules;
                         // The update and delete rules are turned into separate condition strings.
                         // Both builders reset and then set _applyImportConditionForFolders, so
-                        // when both lists are present the delete rules decide the final value.
+                        // when both lists are present the update result is kept and combined
+                        // with the delete one.
+                        bool applyImportConditionForUpdate = true;
                         if (_rules != null && _rules.Count > 0)
                         {
                             PrepareUpdateQueryString(_rules);
+                            applyImportConditionForUpdate = _applyImportConditionForFolders;
                         }
                         if (_deleteRules != null && _deleteRules.Count > 0)
                         {
                             PrepareDeleteQueryString(_deleteRules);
+                            _applyImportConditionForFolders = _applyImportConditionForFolders && applyImportConditionForUpdate;
                         }
                     }
                     catch (Exception ex)
@@ -352,9 +356,9 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                             }
                             else if (mapping.Type == ExportSourceType.NumberField)
                             {
-                                // Number fields are typed as int here, so decimal values cannot be
-                                // held exactly in this column.
-                                _metadataRuleTable.Columns.Add(new DataColumn(mapping.InternalName + "Formula", typeof(int)));
+                                // Number fields are typed as double here, so decimal values can be
+                                // held in this column.
+                                _metadataRuleTable.Columns.Add(new DataColumn(mapping.InternalName + "Formula", typeof(double)));
                             }
                             else if (mapping.Type == ExportSourceType.CurrencyField)
                             {
@@ -453,13 +457,13 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                         else
                                         {
                                             DateTime date = DateTime.MinValue;
-                                            // Any value that parses as a date is treated as a UTC
-                                            // date, whatever the column type. For example,
-                                            // "2020-01-02" becomes 2020-01-02T00:00:00Z. Only a
-                                            // closing quote is appended after the value.
-                                            if (DateTime.TryParse(subrules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out date))
+                                            // On a date column, a value that parses as a date is
+                                            // treated as a UTC date. For example,
+                                            // "2020-01-02" becomes 2020-01-02T00:00:00Z. The
+                                            // value is wrapped in quotes.
+                                            if (mapping.Type == ExportSourceType.DateTimeField && DateTime.TryParse(subrules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out date))
                                             {
-                                                eRules.InternalRule = eRules.InternalRule + subrules.Relation + "[" + subrules.InternalName + "]" + " " + subrules.Operator + " " + date.ToString("s") + "Z" + "'";
+                                                eRules.InternalRule = eRules.InternalRule + subrules.Relation + "[" + subrules.InternalName + "]" + " " + subrules.Operator + " " + "'" + date.ToString("s") + "Z" + "'";
                                                 break;
                                             }
                                             else

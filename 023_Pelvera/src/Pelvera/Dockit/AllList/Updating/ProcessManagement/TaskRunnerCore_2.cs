@@ -235,9 +235,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     this._taskSettings.Metadata.FolderCreatedByOptions = this._mappingSettings.MetadataSettings.FolderCreatedByOptions.ToTaskOption();
                     this._taskSettings.Metadata.FolderCreatedBy = this._mappingSettings.MetadataSettings.FolderCreatedBy;
 
-                    // The modified-by import flag is taken from ImportFileModifiedBy, while every
-                    // other value here comes from a Folder setting.
-                    this._taskSettings.Metadata.ImportFolderModifiedBy = this._mappingSettings.MetadataSettings.ImportFileModifiedBy;
+                    this._taskSettings.Metadata.ImportFolderModifiedBy = this._mappingSettings.MetadataSettings.ImportFolderModifiedBy;
                     this._taskSettings.Metadata.FolderModifiedByOptions = this._mappingSettings.MetadataSettings.FolderModifiedByOptions.ToTaskOption();
                     this._taskSettings.Metadata.FolderModifiedBy = this._mappingSettings.MetadataSettings.FolderModifiedBy;
 
@@ -287,7 +285,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                                 {
                                     // A missing column yields an error description, which then
                                     // goes through the alternate-status fallback below.
-                                    if (this._metadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusColumnName))
+                                    if (dataRows[0].Table.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusColumnName))
                                     {
                                         this._contentApprovalStatusErrorDescription = this.SetContentApprovalStatus(dataRows[0][this._taskSettings.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
                                     }
@@ -320,7 +318,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
                                     if ((((dataRows != null)
                                                 && (dataRows.Length != 0))
-                                                && (this._metadataTable.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusComment))))
+                                                && (dataRows[0].Table.Columns.Contains(this._taskSettings.Metadata.FolderContentApprovalStatusComment))))
                                     {
                                         this._contentApprovalStatusComment = dataRows[0][this._taskSettings.Metadata.FolderContentApprovalStatusComment].ToString();
                                     }
@@ -334,11 +332,11 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
                         // A failed status is retried with the alternate status from the mapping
                         // settings. If that succeeds, the failure is kept only as a warning text.
-                        // This dereferences _mappingSettings, which can be null for the task type
-                        // with no mapping settings.
+                        // A task type with no mapping settings has no alternate status and takes
+                        // the warning branch, as for the file.
                         if ((!string.IsNullOrEmpty(this._contentApprovalStatusErrorDescription)))
                         {
-                            if ((!string.Equals(this._mappingSettings.MetadataSettings.AlternateFolderContentApprovalStatus, i.і(), StringComparison.InvariantCultureIgnoreCase)))
+                            if ((this._mappingSettings != null) && (!string.Equals(this._mappingSettings.MetadataSettings.AlternateFolderContentApprovalStatus, i.і(), StringComparison.InvariantCultureIgnoreCase)))
                             {
                                 this._contentApprovalStatusErrorDescription = this.SetContentApprovalStatus(this._mappingSettings.MetadataSettings.AlternateFolderContentApprovalStatus, true);
                                 if (string.IsNullOrEmpty(this._contentApprovalStatusErrorDescription))
@@ -546,7 +544,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     result = this.ValidateMetadataRule(out errMessage);
                     if ((result == TaskRunnerCore.MetadataRuleValidationResult.Satisfied))
                     {
-                        if ((this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied || this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied))
+                        if ((((this._taskType == i.к()) && (this._action == ItemActionOptions.Delete)) ? this._taskSettings.DeleteRuleSettings.ImportIfRuleSatisfied : this._taskSettings.UpdateRuleSettings.ImportIfRuleSatisfied))
                         {
                             this._doesRuleAllowToImport = true;
                         }
