@@ -1116,6 +1116,7 @@ namespace Pelvera.XPlica.Services14
                                                             {
                                                                 dateTimeConvertedValue = webTimeZone.UTCToLocalTime(dateTimeConvertedValue);
                                                                 item[fieldInternalName] = dateTimeConvertedValue;
+                                                                updateNeeded = true;
                                                             }
                                                             else
                                                             {
@@ -2178,7 +2179,7 @@ namespace Pelvera.XPlica.Services14
                                         if (string.Equals(lobSystemDetail.EncodedPropertyFieldKey, encodedIdentifier, StringComparison.InvariantCultureIgnoreCase))
                                         {
                                             IEntityInstance current = entity.FindSpecific(old.GetIdentity(), lobSystemInstance);
-                                            ICollection<IMethodInstance> mis = ((IDataClass)entity).GetMethodInstances(MethodInstanceType.Finder).Values;
+                                            ICollection<IMethodInstance> mis = ((IDataClass)entity).GetMethodInstances(MethodInstanceType.SpecificFinder).Values;
                                             string viewName = string.Empty;
                                             foreach (var mi in mis)
                                             {
@@ -2704,7 +2705,7 @@ namespace Pelvera.XPlica.Services14
                 {
                     try
                     {
-                        if (detail.ListName != string.Empty || detail.ListName != null)
+                        if (!string.IsNullOrEmpty(detail.ListName))
                         {
                             list = web.Lists[detail.ListName];
                         }
@@ -2865,6 +2866,8 @@ namespace Pelvera.XPlica.Services14
             errorMessage = string.Empty;
             string response = string.Empty;
             SPWeb WorkSpaceWeb = null;
+            SPList parentList = null;
+            bool IsParentVersionEnabled = false;
             try
             {
                 SPWeb topLevelWeb = SPContext.Current.Web;
@@ -2879,8 +2882,8 @@ namespace Pelvera.XPlica.Services14
                         break;
                     }
                 }
-                SPList parentList = topLevelWeb.Lists[new Guid(listId)];
-                bool IsParentVersionEnabled = parentList.EnableVersioning;
+                parentList = topLevelWeb.Lists[new Guid(listId)];
+                IsParentVersionEnabled = parentList.EnableVersioning;
                 if (parentList.EnableVersioning == true)
                 {
                     parentList.EnableVersioning = false;
@@ -2926,16 +2929,25 @@ namespace Pelvera.XPlica.Services14
                         }
                     }
                 }
-
-                if (IsParentVersionEnabled == true)
-                {
-                    parentList.EnableVersioning = true;
-                    parentList.Update();
-                }
             }
             catch (Exception ex)
             {
                 errorMessage = ex.Message;
+            }
+            finally
+            {
+                if (IsParentVersionEnabled == true)
+                {
+                    try
+                    {
+                        parentList.EnableVersioning = true;
+                        parentList.Update();
+                    }
+                    catch (Exception exRestore)
+                    {
+                        errorMessage = exRestore.Message;
+                    }
+                }
             }
 
             return response;
@@ -2987,14 +2999,15 @@ namespace Pelvera.XPlica.Services14
                                     {
                                         foreach (TermSet currentTermSet in currentTermStoreGroup.TermSets)
                                         {
-                                            foreach (Term currentTerm in currentTermSet.GetAllTerms())
+                                            foreach (Term currentTerm in currentTermSet.GetTerms(termLabel, currentTermStore.DefaultLanguage, false, exactMatch ? StringMatchOption.ExactMatch : StringMatchOption.StartsWith, resultCollectionSize, false))
                                             {
                                                 Guid currentGuid = currentTerm.Id;
                                                 string currentTermGuid = currentGuid.ToString();
                                                 string currentTermLabel = currentTerm.Name;
                                                 string currentPathWithGroup = currentTermStoreGroup.Name + Constants.XPlicaServiceTerm + currentTermSet.Name + Constants.XPlicaServiceTerm + currentTerm.GetPath();
 
-                                                TermDetails td = new TermDetails(currentTermGuid, currentTermLabel, currentPathWithGroup, currentTerm.Id.ToString());
+                                                int currentWssId = GetWssIdOfTerm(currentTermStore.Id, currentTermSet.Id, currentGuid);
+                                                TermDetails td = new TermDetails(currentTermGuid, currentTermLabel, currentPathWithGroup, currentWssId.ToString());
                                                 termDetails.Add(td);
                                             }
                                         }

@@ -194,6 +194,7 @@ namespace Microsoft.SharePoint.Taxonomy
         public Term GetTerm(Guid termId) { return GetAllTerms().FirstOrDefault(t => t.Id == termId); }
         public TermCollection GetTerms(string termLabel, bool trimUnavailable) { return new TermCollection(GetAllTerms().Where(t => string.Equals(t.Name, termLabel, StringComparison.OrdinalIgnoreCase))); }
         public TermCollection GetTerms(string termLabel, int lcid, bool defaultLabelOnly) { return GetTerms(termLabel, true); }
+        public TermCollection GetTerms(string termLabel, int lcid, bool defaultLabelOnly, StringMatchOption stringMatchOption, int resultCollectionSize, bool trimUnavailable) { return new TermCollection(GetAllTerms().Where(t => stringMatchOption == StringMatchOption.ExactMatch ? string.Equals(t.Name, termLabel, StringComparison.OrdinalIgnoreCase) : t.Name.StartsWith(termLabel, StringComparison.OrdinalIgnoreCase)).Take(resultCollectionSize)); }
     }
 
     public class Term : TermSetItem
@@ -212,6 +213,8 @@ namespace Microsoft.SharePoint.Taxonomy
 
     public class Label { public string Value { get; set; } public bool IsDefaultForLanguage { get; set; } public int Language { get; set; } }
     public class LabelCollection : List<Label> { }
+
+    public enum StringMatchOption { StartsWith = 0, ExactMatch = 1 }
 
     public class TermCollection : List<Term>
     {
