@@ -250,6 +250,47 @@ namespace ServerServices.Tests
             Assert.Equal("Europe", region.Label);
         }
 
+        [Fact]
+        public void AddOrUpdateListItem_SavesAnItemWhoseXmlSetsOnlyADate()
+        {
+            var url = AddItem("Milestones", 100, "kick-off");
+            var milestones = Web().ListByTitle("Milestones");
+            milestones.Fields.Add("<Field ID=\"{" + Guid.NewGuid() + "}\" Name=\"DueDate\" StaticName=\"DueDate\" DisplayName=\"Due Date\" Type=\"DateTime\" />");
+            milestones.Save();
+            var service = _host.Service<XPlicaService14>("XPlica14");
+            service.SPServiceHeaderValue = new SPServiceHeader { ServiceParity = ClientHeaders.Encrypt("XPlicaServiceHeader"), ServiceVersion = "XPlicaWSVersion2" };
+            Assert.True(service.Verify());
+            var doc = new XmlDocument();
+            doc.LoadXml("<Fields><XPlicaProperty XPlicaServiceFieldName=\"DueDate\">2024-06-15T12:00:00Z</XPlicaProperty></Fields>");
+            var details = new SPMetadataUpdateDetails { UpdateType = SPMetadataUpdateType.UpdateApprovalStatus, SuppressVersion = true };
+
+            service.AddOrUpdateListItem(string.Empty, string.Empty, url, true, doc.DocumentElement, details);
+
+            Assert.Equal(new DateTime(2024, 6, 15, 12, 0, 0, DateTimeKind.Utc), ((DateTime)ReadItem(url)["DueDate"]).ToUniversalTime());
+        }
+
+        [Fact]
+        public void GetTermsByLabel_ReturnsOnlyTheTermsOfThatLabelWithTheirWssIds()
+        {
+            var asia = Guid.NewGuid();
+            var site = Web().Site;
+            site.Json["TermStores"] = new JArray(new JObject
+            {
+                ["Id"] = Guid.NewGuid().ToString(), ["Name"] = "Managed Metadata Service",
+                ["Groups"] = new JArray(new JObject { ["Id"] = Guid.NewGuid().ToString(), ["Name"] = "Sales", ["TermSets"] = new JArray(new JObject { ["Id"] = Guid.NewGuid().ToString(), ["Name"] = "Regions", ["Terms"] = new JArray(
+                    new JObject { ["Id"] = Guid.NewGuid().ToString(), ["Name"] = "Europe", ["Terms"] = new JArray() },
+                    new JObject { ["Id"] = asia.ToString(), ["Name"] = "Asia", ["Terms"] = new JArray() }) }) })
+            });
+            site.Save();
+
+            var terms = _host.Service<XPlicaService14>("XPlica14").GetTermsByLabel(Guid.NewGuid(), "Region", "Asia", true, 10);
+
+            var term = Assert.Single(terms);
+            Assert.Equal(asia.ToString(), term.TermGUID);
+            int wssId;
+            Assert.True(int.TryParse(term.TermWssID, out wssId));
+        }
+
         private string Post(string body)
         {
             var request = (HttpWebRequest)WebRequest.Create(_host.SiteUrl + "/PelveraPages/SWebPart.aspx");

@@ -73,6 +73,15 @@ namespace ServerServices.Tests
     }
 
     [XmlType(Namespace = Soap.Ns)]
+    public class TermDetails
+    {
+        public string TermGUID;
+        public string TermLabel;
+        public string TermPath;
+        public string TermWssID;
+    }
+
+    [XmlType(Namespace = Soap.Ns)]
     public class ListCreationDetails
     {
         [XmlAttribute] public string Description;
@@ -150,6 +159,13 @@ namespace ServerServices.Tests
         [SoapHeader("SPMetadataUpdaterHeaderValue")]
         [SoapDocumentMethod(Soap.Ns + "UpdateListItem", RequestNamespace = Soap.Ns, ResponseNamespace = Soap.Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public void UpdateListItem(string itemUrl, bool doesVersionSupressRequired, XmlElement updateXml) { Invoke("UpdateListItem", new object[] { itemUrl, doesVersionSupressRequired, updateXml }); }
+
+        [SoapHeader("SPMetadataUpdaterHeaderValue")]
+        [SoapDocumentMethod(Soap.Ns + "AddOrUpdateListItem", RequestNamespace = Soap.Ns, ResponseNamespace = Soap.Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public string AddOrUpdateListItem(string listUrl, string folderUrl, string itemUrl, bool doesVersionSupressRequired, XmlElement updateXml, SPMetadataUpdateDetails details) { return (string)Invoke("AddOrUpdateListItem", new object[] { listUrl, folderUrl, itemUrl, doesVersionSupressRequired, updateXml, details })[0]; }
+
+        [SoapDocumentMethod(Soap.Ns + "GetTermsByLabel", RequestNamespace = Soap.Ns, ResponseNamespace = Soap.Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
+        public TermDetails[] GetTermsByLabel(Guid listGuid, string fieldName, string termLabel, bool exactMatch, int resultCollectionSize) { return (TermDetails[])Invoke("GetTermsByLabel", new object[] { listGuid, fieldName, termLabel, exactMatch, resultCollectionSize })[0]; }
 
         [SoapHeader("SPMetadataUpdaterHeaderValue")]
         [SoapDocumentMethod(Soap.Ns + "CreateList", RequestNamespace = Soap.Ns, ResponseNamespace = Soap.Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
