@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Pelvera.SharePoint.Remoting.UI
 Imports Pelvera.XPlica.UIManagement
 
-' Issue 19, job 1 of the migrator UI (039): the task wizard's items page (Wizards/Views/ItemsExportView) for a "Default"
+' Job 1 of the migrator UI (039): the task wizard's items page (Wizards/Views/ItemsExportView) for a "Default"
 ' task, from the start (starts/ListUpdater, "migrate <task> Default", behind its licence check). The task's items are
 ' 018's export item table (the task type the wizard saves is the one ExportItemsDataFile builds its table for), and the
 ' page reads and writes its rows under that table's column names. The program data root is a folder of this test's own.

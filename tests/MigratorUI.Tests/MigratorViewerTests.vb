@@ -1,6 +1,6 @@
 Imports Pelvera.XPlica.Exporting.Model
 
-' The migrator UI's viewer-side screens of issue 19 (jobs 3-6) that the publish wizard opens: its task name, schedule and
+' The migrator UI's viewer-side screens (jobs 3-6) that the publish wizard opens: its task name, schedule and
 ' accounts page (job 6).
 Public Class MigratorViewerTests
 
