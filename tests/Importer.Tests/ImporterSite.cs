@@ -138,7 +138,7 @@ namespace Importer.Tests
         public string ActivityLog => File.ReadAllText(Path.Combine(LogFolder, "TaskActivity.jet"));
 
         /// <summary>
-        /// The connection the runner keeps to the library it imports to (TaskRunner.15 reuses it while the
+        /// The connection the runner keeps to the library it imports to (TaskRunner.TargetConnectAndMigration reuses it while the
         /// destination stays in that library), made as the runner's own TargetConnectProcess makes it once the
         /// request-parity check (032's HttpRequestManager, hidden key values) has let it through: Windows credentials,
         /// the Default provider, multiple contexts; the web of the destination and its library.

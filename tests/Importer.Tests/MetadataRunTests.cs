@@ -66,7 +66,7 @@ namespace Importer.Tests
 
         /// <summary>
         /// A folder whose modified-by user the task gives no value for takes the modified-by alternate user that the
-        /// task names, while the created-by alternate is SharePoint's default (TaskRunner.4, folder modified-by).
+        /// task names, while the created-by alternate is SharePoint's default (TaskRunner.FolderSystemMetadata, folder modified-by).
         /// </summary>
         [Fact]
         public void FolderModifiedByTakesItsOwnAlternateUser()
@@ -103,7 +103,7 @@ namespace Importer.Tests
 
         /// <summary>
         /// The days-between formula (gettimetostring) on a file's created date under a day-first culture: the date,
-        /// which the file's properties give as text of the current culture, is read in that culture (TaskRunner.25).
+        /// which the file's properties give as text of the current culture, is read in that culture (TaskRunner.SolveFormula).
         /// </summary>
         [Fact]
         public void DaysSinceTheFilesCreatedDateUnderADayFirstCulture()
@@ -136,7 +136,7 @@ namespace Importer.Tests
 
         /// <summary>
         /// The days-between formula on a date of the item's metadata row, with no date format set for the task: the date
-        /// is read without a format, as the formula's main value is (TaskRunner.25).
+        /// is read without a format, as the formula's main value is (TaskRunner.SolveFormula).
         /// </summary>
         [Fact]
         public void DaysSinceAMetadataDateWithNoDateFormat()

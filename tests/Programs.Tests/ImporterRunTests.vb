@@ -58,7 +58,7 @@ Partial Public Class ImporterRunTests
     End Sub
 
     ''' <summary>
-    ''' The connection the runner keeps to its library (TaskRunner.15 reuses it while the destination stays there),
+    ''' The connection the runner keeps to its library (TaskRunner.TargetConnectAndMigration reuses it while the destination stays there),
     ''' made as the runner makes it once 032's request-parity check has let it through: HttpRequestManager's plain
     ''' constructor, Windows credentials and its protocol managers; then the web and the library of the URL.
     ''' </summary>

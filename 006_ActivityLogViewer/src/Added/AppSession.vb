@@ -15,7 +15,7 @@ Namespace Core
             Return _history
         End Function
 
-        ''' <summary>The statistics file that the importer's runner (010 TaskRunner.20) saves in the run's folder.</summary>
+        ''' <summary>The statistics file that the importer's runner (010 TaskRunner.ConstructorsAndPhases) saves in the run's folder.</summary>
         Private Const RunStatisticsFileName As String = "TaskStatus.xml"
 
         ''' <summary>

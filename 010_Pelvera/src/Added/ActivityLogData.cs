@@ -4,7 +4,7 @@ using System;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
-    /// <summary>One row of the run's activity log (TaskRunner.26 TrackProcess writes its fields in this order).</summary>
+    /// <summary>One row of the run's activity log (TaskRunner.ActivityTracking TrackProcess writes its fields in this order).</summary>
     public class ActivityLogData
     {
         public DateTime ActivtyDate { get; set; } = DateTime.Now;
@@ -30,7 +30,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public string Info { get; set; } = string.Empty;
     }
 
-    /// <summary>One row of an earlier run's activity log, read back to move the files it names (TaskRunner.10).</summary>
+    /// <summary>One row of an earlier run's activity log, read back to move the files it names (TaskRunner.MoveProcess).</summary>
     public class ItemActivityDetails
     {
         public int EntryIndex { get; set; }
@@ -41,7 +41,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public string Info { get; set; } = string.Empty;
     }
 
-    /// <summary>Which part of a source folder is imported. The whole tree is the default (TaskRunner.17 traverses a
+    /// <summary>Which part of a source folder is imported. The whole tree is the default (TaskRunner.ImportProcess traverses a
     /// folder's files and subfolders for the default value).</summary>
     public enum FolderTraversalOption
     {

@@ -1,5 +1,5 @@
 // The client of the site's external-data resolve web service (/_vti_bin/BDCFieldsResolver.asmx; missing from the first
-// commit beside its ResolveStatus and ResolveCompletedEventHandler), written from its callers (TaskRunner.2 Resolve;
+// commit beside its ResolveStatus and ResolveCompletedEventHandler), written from its callers (TaskRunner.TaxonomyAndContentType Resolve;
 // the other versions' BdcFields/Attribute.cs and DocumentImport/ImportTask.cs call it the same way): Resolve finds the
 // entity instance of an external system whose column holds a value and answers how it matched and the instance's
 // identifier. The stand-in server in stubs/ serves no such endpoint: there the call fails and the callers log it and

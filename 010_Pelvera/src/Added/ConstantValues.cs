@@ -1,4 +1,4 @@
-// The content type id the importer's runner compares folders' content types with (TaskRunner.17 names it
+// The content type id the importer's runner compares folders' content types with (TaskRunner.ImportProcess names it
 // CE.SPContentTypeId_DocumentSet through Pelvera.XPlica.Exporting.ConstantValues; missing from the first commit).
 namespace Pelvera.XPlica.Exporting
 {

@@ -1,5 +1,5 @@
-// The document-set version capture under the call forms of the runner (missing from the first commit): TaskRunner.17
-// hands the server service's client the folder's document set and its library id, TaskRunner.22 the library and its id
+// The document-set version capture under the call forms of the runner (missing from the first commit): TaskRunner.ImportProcess
+// hands the server service's client the folder's document set and its library id, TaskRunner.FolderProcess the library and its id
 // (as 018's runners hand it the list and its id). The server service (SPMetadataUpdaterService.CaptureDocumentSetVersion
 // of parts 036/037) takes the library id and the folder's URL; the first argument only names the document set.
 using System;

@@ -1,4 +1,4 @@
-// Three forms in which the runner's partial files (TaskRunner.18, 19, 23) call the error log and that the error-log
+// Three forms in which the runner's partial files (TaskRunner.ValidName, InventoryProcess, FileAndUpdateProcess) call the error log and that the error-log
 // writer of 017 does not take: the caller itself, the calling method or a result code in place of the module or function name. They
 // write through the writer's own (module, function, messages) form with the names of those.
 using System.Reflection;
@@ -20,7 +20,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             return writer.WriteToLog(moduleName, method.Name, errorMessages);
         }
 
-        /// <summary>A result code stands for the function (TaskRunner.23): its name is written.</summary>
+        /// <summary>A result code stands for the function (TaskRunner.FileAndUpdateProcess): its name is written.</summary>
         internal static bool WriteToLog(this IErrorLogWriter writer, string moduleName, ErrorID errorID, params object[] errorMessages)
         {
             return writer.WriteToLog(moduleName, errorID.ToString(), errorMessages);

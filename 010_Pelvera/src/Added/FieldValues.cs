@@ -3,10 +3,10 @@ using System;
 
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
-    /// <summary>The value a default or custom field of an imported item gets, as each step resolves it (TaskRunner.5:
-    /// FieldValues, the fullest; TaskRunner.Main reads the same list as CustomFieldInformation, TaskRunner.3 builds it as
-    /// TaxonomyFieldValue, TaskRunner.4 as FolderSystemDateMetadata, TaskRunner.2 as ContentTypeResult and
-    /// TaskRunner.ReviewApprovalSettings as TargetFileContentApprovalStatus; TaskRunner.23 reads its value as value; the
+    /// <summary>The value a default or custom field of an imported item gets, as each step resolves it (TaskRunner.FieldValueAssignment:
+    /// FieldValues, the fullest; TaskRunner.Main reads the same list as CustomFieldInformation, TaskRunner.CreatedByAndFolderApproval builds it as
+    /// TaxonomyFieldValue, TaskRunner.FolderSystemMetadata as FolderSystemDateMetadata, TaskRunner.TaxonomyAndContentType as ContentTypeResult and
+    /// TaskRunner.ReviewApprovalSettings as TargetFileContentApprovalStatus; TaskRunner.FileAndUpdateProcess reads its value as value; the
     /// project file points those names here): the field, the value for the library (and its second form: universal
     /// time or the user's identity), and what went wrong.</summary>
     public partial class FieldValues
@@ -14,7 +14,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public string FieldName { get; set; } = string.Empty;
         public string FieldInternalName { get; set; } = string.Empty;
         public object FieldValue { get; set; }
-        /// <summary>The message for the field (not mapped, mandatory, or what failed; TaskRunner.5).</summary>
+        /// <summary>The message for the field (not mapped, mandatory, or what failed; TaskRunner.FieldValueAssignment).</summary>
         public object MetadataValue { get; set; }
         /// <summary>The value's second form: its universal time (dates) or the user's identity (users).</summary>
         public object SecondaryValue { get; set; }

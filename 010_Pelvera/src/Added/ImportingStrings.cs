@@ -25,7 +25,7 @@ namespace Pelvera.Dockit.CommonLibrary
 }
 namespace Pelvera.Dockit.Importing
 {
-    /// <summary>The runner's exception texts (TaskRunner.17 names the table ex).</summary>
+    /// <summary>The runner's exception texts (TaskRunner.ImportProcess names the table ex).</summary>
     public static class ExceptionMessages
     {
         public const string FolderCreationFailedErrorMessage = nameof(FolderCreationFailedErrorMessage);
@@ -34,7 +34,7 @@ namespace Pelvera.Dockit.Importing
     public static partial class ApplicationStringConstants
     {
         public const string AfterItemProcess = nameof(AfterItemProcess);
-        // The separator of a source path's folders (TaskRunner.17 takes a file's name after it): the host file
+        // The separator of a source path's folders (TaskRunner.ImportProcess takes a file's name after it): the host file
         // system's, a backslash on Windows.
         public static readonly string BackSlash = System.IO.Path.DirectorySeparatorChar.ToString();
         public const string BeforeItemProcess = nameof(BeforeItemProcess);

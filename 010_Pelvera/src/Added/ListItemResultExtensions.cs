@@ -1,4 +1,4 @@
-// What the runner's list-item request handlers (TaskRunner.27 FileRequestHandler and FolderRequestHandler) read of a
+// What the runner's list-item request handlers (TaskRunner.RequestHandlers FileRequestHandler and FolderRequestHandler) read of a
 // collected item (missing from the first commit): the project file names 032's ListItemRequestResult ListItemResult for
 // them, and these are its members under the handlers' names: the item's server-relative URL (FileRef), its id and the
 // size of the whole result set.

@@ -1,4 +1,4 @@
-// The runner's (TaskRunner.5, 8, 20, 28) reader of a source's NTFS rights, shares and accounts: the shared library's
+// The runner's (TaskRunner.FieldValueAssignment, UserMappingAndNtfsPermissions, ConstructorsAndPhases, FieldsAndBusinessData) reader of a source's NTFS rights, shares and accounts: the shared library's
 // FileRightsReader (020) under the names the runner calls its members by.
 using System.Collections.Generic;
 using System.Net;

@@ -1,5 +1,5 @@
 // The view query a list-item request handler hands to the request (missing from the first commit), written from
-// TaskRunner.27: the handler builds it empty and sets its view XML (CAML <View>) once.
+// TaskRunner.RequestHandlers: the handler builds it empty and sets its view XML (CAML <View>) once.
 namespace Pelvera.Dockit.Importing.ProcessManagement
 {
     public class RemoteQuery

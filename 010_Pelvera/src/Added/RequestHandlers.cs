@@ -1,5 +1,5 @@
 // Contracts of the runner's list-item request handlers (missing from the first commit), written from their
-// implementers, TaskRunner's FileRequestHandler and FolderRequestHandler (TaskRunner.27). The plain request
+// implementers, TaskRunner's FileRequestHandler and FolderRequestHandler (TaskRunner.RequestHandlers). The plain request
 // members are the remote object model's own (032, RequestManagement): a handler is a collect request.
 using System;
 using Pelvera.SharePoint.Remoting.RequestManagement;

@@ -1,6 +1,6 @@
 // What the runner asks of its connection to the target when it connects and when it checks and assigns permissions
-// (missing from the first commit), written from its callers: TaskRunner.15 (TargetConnectProcess hands the connection
-// the runner's sign-in cookies), TaskRunner.9 (a client context for the connecting site, the kind of connection the
+// (missing from the first commit), written from its callers: TaskRunner.TargetConnectAndMigration (TargetConnectProcess hands the connection
+// the runner's sign-in cookies), TaskRunner.SharePermissionsAndRoles (a client context for the connecting site, the kind of connection the
 // list-rights check needs, and the sign-in of the site users service proxy), over 032's HttpRequestManager.
 using System.Net;
 using System.Web.Services.Protocols;
@@ -40,7 +40,7 @@ namespace Pelvera.SharePoint.Remoting.RequestManagement
             AssociateCredentialConfiguration(proxy, siteUrl);
         }
 
-        /// <summary>The kind of the connection, by the server's version family and its sign-in (TaskRunner.9 checks list
+        /// <summary>The kind of the connection, by the server's version family and its sign-in (TaskRunner.SharePermissionsAndRoles checks list
         /// rights only where the client object model is offered).</summary>
         public ServicePointAuthenticationTypes GetAuthenticationType()
         {

@@ -1,4 +1,4 @@
-// The protocol a connection writes item values with (missing from the first commit): TaskRunner.28
+// The protocol a connection writes item values with (missing from the first commit): TaskRunner.FieldsAndBusinessData
 // SetMetadataValueForBDC writes an external-data field's shown value as it stands above the web-service protocols
 // (GetProtocolType() > 2) and with the business-data prefix below them; List.GetApiMode answers in the same terms.
 namespace Pelvera.SharePoint.Remoting.RequestManagement

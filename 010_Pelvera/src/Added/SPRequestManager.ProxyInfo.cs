@@ -1,4 +1,4 @@
-// The sign-in cookies a connection takes along (missing from the first commit): TaskRunner.14 hands the runner's
+// The sign-in cookies a connection takes along (missing from the first commit): TaskRunner.FolderImportConditions hands the runner's
 // cookie container to the connection it opens to resolve a document id (siteContext.ProxyInfo(_container)).
 using System.Net;
 

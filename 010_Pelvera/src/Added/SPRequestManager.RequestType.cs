@@ -1,4 +1,4 @@
-// The kind of requests a connection makes (missing from the first commit): TaskRunner.6 compares it with
+// The kind of requests a connection makes (missing from the first commit): TaskRunner.FileImportProcess compares it with
 // RequestType.RemoteServer to choose how a file's content and metadata go up (at and above RemoteServer the
 // metadata is staged and written with the upload, below it the web-service path writes it after the upload).
 namespace Pelvera.SharePoint.Remoting.RequestManagement

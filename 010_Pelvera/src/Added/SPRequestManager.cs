@@ -1,5 +1,5 @@
 // The importer's connection to its target (SPRequestManager and its web reference, missing from the first commit),
-// written from its callers (TaskRunner.15, 16, 28: connect to the destination web, check and grant site admin, list a
+// written from its callers (TaskRunner.TargetConnectAndMigration, LibraryProcess, FieldsAndBusinessData: connect to the destination web, check and grant site admin, list a
 // folder's files and folders, read the signed-in user) over 032's HttpRequestManager, whose Connect signs in and finds
 // the web of a URL, and SharePoint's client library (in this build the stand-in in stubs/Microsoft.SharePoint.Client).
 using System;
@@ -38,10 +38,10 @@ namespace Pelvera.SharePoint.Remoting.RequestManagement
         /// <summary>The task's log folder.</summary>
         public string TaskLogFilePath { get; set; }
 
-        /// <summary>Whether the target is SharePoint Online (TaskRunner.13 checks names and lengths by its rules).</summary>
+        /// <summary>Whether the target is SharePoint Online (TaskRunner.FileImportConditions checks names and lengths by its rules).</summary>
         public bool IsOffice365Site => SharepointType == SharePointType.SharePointOnline;
 
-        /// <summary>The same check under the name TaskRunner.14 calls it by, in the places where TaskRunner.13 reads IsOffice365Site.</summary>
+        /// <summary>The same check under the name TaskRunner.FolderImportConditions calls it by, in the places where TaskRunner.FileImportConditions reads IsOffice365Site.</summary>
         public bool IsNetworkConnectionAvailable() { return IsOffice365Site; }
 
         public ManagedServiceType ServiceType => SharepointType == SharePointType.SharePointOnline ? ManagedServiceType.SharePointOnline : ManagedServiceType.SharePointOnPremise;
@@ -86,7 +86,7 @@ namespace Pelvera.SharePoint.Remoting.RequestManagement
             return user.LoginName;
         }
 
-        // The connection's state under the names the runner's versions ask for it (TaskRunner.2, 8, 9, 12, 27).
+        // The connection's state under the names the runner's versions ask for it (TaskRunner.TaxonomyAndContentType, UserMappingAndNtfsPermissions, SharePermissionsAndRoles, MetadataRuleRows, RequestHandlers).
         public SPVersionFamily GetVersionFamily() { return VersionFamily; }
         public SPVersion GetVersion() { return ServerVersion; }
         public ICredentials GetCredentials() { return Credentials; }

@@ -1,6 +1,6 @@
 // Base of the importer's task runner (missing from the first commit), written from TaskRunner's constructors and its
-// run loop (TaskRunner.15 MigrationProcess calls the template steps in this order: PrepareMigrationProcess,
-// BeginMigrationProcess, EndMigrationProcess; TaskRunner.20 overrides them). It keeps the task, the user and the
+// run loop (TaskRunner.TargetConnectAndMigration MigrationProcess calls the template steps in this order: PrepareMigrationProcess,
+// BeginMigrationProcess, EndMigrationProcess; TaskRunner.ConstructorsAndPhases overrides them). It keeps the task, the user and the
 // credentials the runner is built with.
 using System.IO;
 using System.Net;

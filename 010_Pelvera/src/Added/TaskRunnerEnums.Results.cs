@@ -1,8 +1,8 @@
 // Result codes, a column name and the environment probe that the runner TaskRunner names and no file of the first
-// commit holds (missing from the first commit), written from their callers: TaskRunner.17 (FileStatus: the re-import
-// walk re-queues the files whose earlier activity result says imported), TaskRunner.26 (ActionResult: TrackProcess
-// keeps the status of a validation entry that would be skipped), TaskRunner.24 (FileEntityAttributes: the batch row's
-// relative path column) and TaskRunner.21 (EnvironmentDetector: RunTask logs the runtime before it starts).
+// commit holds (missing from the first commit), written from their callers: TaskRunner.ImportProcess (FileStatus: the re-import
+// walk re-queues the files whose earlier activity result says imported), TaskRunner.ActivityTracking (ActionResult: TrackProcess
+// keeps the status of a validation entry that would be skipped), TaskRunner.HelpersAndEvaluate (FileEntityAttributes: the batch row's
+// relative path column) and TaskRunner.RunAndCancelTask (EnvironmentDetector: RunTask logs the runtime before it starts).
 using System;
 using Pelvera.Windows.Application.Logging;
 

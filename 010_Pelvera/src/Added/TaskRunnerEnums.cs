@@ -43,7 +43,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     }
 
     /// <summary>The content approval status of an item. The first five line up with DocKIT's ContentApprovalStatusOptions
-    /// and the server service's status (TaskRunner.3 casts the option to the status); Undefined leaves the status as the
+    /// and the server service's status (TaskRunner.CreatedByAndFolderApproval casts the option to the status); Undefined leaves the status as the
     /// library gives it.</summary>
     public enum SPContentApprovalStatusType
     {
@@ -56,7 +56,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         contApp_Pending = Pending
     }
 
-    /// <summary>Positions of the default fields in an item's DefaultFields, in the order AssignDefaultFieldsValue (TaskRunner.5)
+    /// <summary>Positions of the default fields in an item's DefaultFields, in the order AssignDefaultFieldsValue (TaskRunner.FieldValueAssignment)
     /// fills them.</summary>
     public enum DefaultItemFields
     {

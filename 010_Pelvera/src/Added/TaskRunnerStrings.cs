@@ -553,7 +553,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     }
     public static partial class ApplicationConstants
     {
-        public const string CSVMigration = TaskTypeValue.ContentImport; // the task type of a migration driven by a CSV list of paths: the runner's batch import (TaskRunner.20 reads its batch file)
+        public const string CSVMigration = TaskTypeValue.ContentImport; // the task type of a migration driven by a CSV list of paths: the runner's batch import (TaskRunner.ConstructorsAndPhases reads its batch file)
         public const string CSVMigrationv10 = nameof(CSVMigrationv10);
         public const string CopyMetaDataFileSuffix = nameof(CopyMetaDataFileSuffix);
         public static class CustomSourceColumns
@@ -585,7 +585,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     {
         public const string HistoryandAudit = nameof(HistoryandAudit);
         public const string IsEnabled = nameof(IsEnabled);
-        public const string ItemFullPath = StringResource.SourcePathColumnName; // the entry's columns as TaskRunner.14 reads them
+        public const string ItemFullPath = StringResource.SourcePathColumnName; // the entry's columns as TaskRunner.FolderImportConditions reads them
         public const string ItemServerPath = StringResource.DestinationUrlColumnName;
         public const string Metadata = nameof(Metadata);
         public const string OwnerandAuthor = nameof(OwnerandAuthor);
@@ -761,7 +761,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public const string MetadataAdditionPreview = nameof(MetadataAdditionPreview);
         public const string MetadataOnlyMigration = nameof(MetadataOnlyMigration);
         public const string MetadataReimport = nameof(MetadataReimport);
-        public const string SharePointContentReimport = TaskRunner.REIMPORT_TASK_PREFIX + DocumentMigration; // the re-import of a document migration: TaskRunner.21 names it by its re-import prefix (TaskRunner.REIMPORT_TASK_PREFIX) before the task's type
+        public const string SharePointContentReimport = TaskRunner.REIMPORT_TASK_PREFIX + DocumentMigration; // the re-import of a document migration: TaskRunner.RunAndCancelTask names it by its re-import prefix (TaskRunner.REIMPORT_TASK_PREFIX) before the task's type
     }
     public static partial class ErrorLogNames
     {
@@ -1050,7 +1050,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     {
         public const string Video = nameof(Video);
     }
-    /// <summary>The result codes an item's activity record carries (TaskRunner.23 stores them as numbers and logs them).</summary>
+    /// <summary>The result codes an item's activity record carries (TaskRunner.FileAndUpdateProcess stores them as numbers and logs them).</summary>
     public enum ErrorID
     {
         GenericFailure = 1,
@@ -1112,7 +1112,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     {
         public const string TaskName = nameof(TaskName);
     }
-    /// <summary>The task-type names that TaskRunner.17 reads from the runner's _settings (placeholders as above).</summary>
+    /// <summary>The task-type names that TaskRunner.ImportProcess reads from the runner's _settings (placeholders as above).</summary>
     public partial class TaskTypeNames
     {
         public string ImportDocuments => nameof(ImportDocuments);

@@ -1,4 +1,4 @@
-// The upload checks TaskRunner.13 (and TaskRunner.17, which restores the limit) asks the server service client
+// The upload checks TaskRunner.FileImportConditions (and TaskRunner.ImportProcess, which restores the limit) asks the server service client
 // (_x64updater, 018's SPMetadataRemoteUpdater) for, missing from the first commit: the web application's blocked file
 // types and maximum upload size, and raising that size for a large file. No operation of the program's server services
 // (036/037) serves them, and SharePoint's client library tells neither, so the answers are the ones the callers take

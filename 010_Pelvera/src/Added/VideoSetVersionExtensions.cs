@@ -1,4 +1,4 @@
-// The capture of a video set's version under the call form TaskRunner.6 (CaptureVideoSet) uses, missing from the first
+// The capture of a video set's version under the call form TaskRunner.FileImportProcess (CaptureVideoSet) uses, missing from the first
 // commit: the runner hands the library and its web, the server service's client (018's SPMetadataRemoteUpdater) takes
 // the library's id; the server service's CaptureDocumentSetVersion (037) takes a version of the document set (a video
 // set is one) at the folder's URL.

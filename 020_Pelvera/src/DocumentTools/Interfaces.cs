@@ -92,7 +92,7 @@ namespace Pelvera.DocKIT.Controls
         MetadataFileColumn,
         UseSpecifiedValue,
         // Comments from the file's custom or summary document properties, from a function, or the specified text as it
-        // stands without its tags filled in (the importer's runner, 010 TaskRunner.3, ReviewApprovalSettings).
+        // stands without its tags filled in (the importer's runner, 010 TaskRunner.CreatedByAndFolderApproval, ReviewApprovalSettings).
         FromCustomProperty,
         FromSummaryProperty,
         UseFunction,
@@ -112,7 +112,7 @@ namespace Pelvera.DocKIT.Controls
         Specified,
         FromMetadata,
         UseFunction,
-        // A comment from the file's custom or summary document properties (the importer's runner, 010 TaskRunner.3).
+        // A comment from the file's custom or summary document properties (the importer's runner, 010 TaskRunner.CreatedByAndFolderApproval).
         FromCustomProperty,
         FromSummaryProperty,
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
@@ -145,7 +145,7 @@ namespace Pelvera.DocKIT.Controls
         DoNotUpdate,
         DoNothing,
         // A status from the file's summary document properties, from a function, or the specified text (the importer's
-        // runner, 010 TaskRunner.3, ReviewApprovalSettings).
+        // runner, 010 TaskRunner.CreatedByAndFolderApproval, ReviewApprovalSettings).
         FromSummaryProperty,
         UseFunction,
         UseSpecifiedValue,
@@ -183,7 +183,7 @@ namespace Pelvera.DocKIT.Controls
         Specified,
         FromMetadata,
         Usefunction,
-        // A name from the file's (folder's) custom or summary document properties (the importer's runner, 010 TaskRunner.12, 13).
+        // A name from the file's (folder's) custom or summary document properties (the importer's runner, 010 TaskRunner.MetadataRuleRows, FileImportConditions).
         FromCustomProperty,
         FromSummaryProperty,
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
@@ -229,7 +229,7 @@ namespace Pelvera.DocKIT.Controls
         FileSystem = 1,
         CustomProperty = 3,
         UseValueInLastVersion = 7,
-        // A date given by a formula (the importer's runner, 010 TaskRunner.4 and ReviewApprovalSettings).
+        // A date given by a formula (the importer's runner, 010 TaskRunner.FolderSystemMetadata and ReviewApprovalSettings).
         UseFunction = 8,
         // The other version's mapping choices that no member above stands for: overwrite the item's value, or
         // preserve it (010 App.Models.ImportJob.ConvertMetadataOption).

@@ -89,14 +89,14 @@ namespace Pelvera.DocKIT
             TaskRunnerStatusUpdate?.Invoke(this, new TaskRunnerStatusUpdateEventArgs(actionName, sourceText, destinationText, percentageCompleted, overallPercentageCompleted));
         }
 
-        // The forms in which the runners report their counts with the status (010 TaskRunner.26, 018 TaskRunnerCore) and
+        // The forms in which the runners report their counts with the status (010 TaskRunner.ActivityTracking, 018 TaskRunnerCore) and
         // the move dialog its end (027 MoveItemsDialog); the listeners read the action and the overall progress.
         public void OnTaskRunnerStatusUpdate(string status, int overallPercentageCompleted, string sourceText, string destinationText, string success, string errors, string ignored, int state)
         {
             OnTaskRunnerStatusUpdate(status, sourceText, destinationText, 0, overallPercentageCompleted);
         }
 
-        // 010 TaskRunner.21 gives the counts as numbers.
+        // 010 TaskRunner.RunAndCancelTask gives the counts as numbers.
         public void OnTaskRunnerStatusUpdate(string status, int overallPercentageCompleted, string sourceText, string destinationText, int success, int errors, string ignored, int state)
         {
             OnTaskRunnerStatusUpdate(status, sourceText, destinationText, 0, overallPercentageCompleted);

@@ -1,7 +1,7 @@
-// What the runner reads of the content type an item is imported with (missing from the first commit): TaskRunner.5's
+// What the runner reads of the content type an item is imported with (missing from the first commit): TaskRunner.FieldValueAssignment's
 // AssignMetadataValues and AssignExternalMetadataValues check only the content type's required columns
 // (ContentTypes.FieldNames) for mandatory values. The content type is SharePoint's client library's (in this build the
-// stand-in in stubs/Microsoft.SharePoint.Client), which AssignContentType (TaskRunner.2) leaves in the item's first
+// stand-in in stubs/Microsoft.SharePoint.Client), which AssignContentType (TaskRunner.TaxonomyAndContentType) leaves in the item's first
 // default field; the project file names it ContentTypes and DocumentSetRemoteDAO, and TaskRunner.Main reads its id as
 // ContentTypeId to tell a document set. The extensions stand in the runner's namespace, which all its files see.
 using System;

@@ -1,8 +1,8 @@
 // The target library's files and folders under the call forms the runner's versions use (missing from the first
-// commit): TaskRunner.17 GetOrCreateItem and TaskRunner.23 GetNewEntry (the file an item is uploaded to, by its URL
-// relative to the web), TaskRunner.27 GetFile/GetFolder (an item its list-item request found, by its server-relative
-// FileRef), TaskRunner.22 DefaultFields (the library's id, which the server service's document-set capture takes) and
-// TaskRunner.23 Dispose (the file step lets go of its library when it ends).
+// commit): TaskRunner.ImportProcess GetOrCreateItem and TaskRunner.FileAndUpdateProcess GetNewEntry (the file an item is uploaded to, by its URL
+// relative to the web), TaskRunner.RequestHandlers GetFile/GetFolder (an item its list-item request found, by its server-relative
+// FileRef), TaskRunner.FolderProcess DefaultFields (the library's id, which the server service's document-set capture takes) and
+// TaskRunner.FileAndUpdateProcess Dispose (the file step lets go of its library when it ends).
 using System;
 
 namespace Pelvera.SharePoint.Lists
@@ -42,7 +42,7 @@ namespace Pelvera.SharePoint.Lists
             return folder;
         }
 
-        /// <summary>The library's id under the name TaskRunner.22 hands it to the document-set capture by.</summary>
+        /// <summary>The library's id under the name TaskRunner.FolderProcess hands it to the document-set capture by.</summary>
         public Guid DefaultFields => Id;
 
         /// <summary>Forgets the fields and content types read of the library, so that they are read afresh.</summary>

@@ -1,7 +1,7 @@
 // What the runner's metadata steps ask of the target library beyond List.cs (missing from the first commit), written
-// from those callers: the folders' default column values (TaskRunner.5 AssignMetadataValues and
+// from those callers: the folders' default column values (TaskRunner.FieldValueAssignment AssignMetadataValues and
 // AssignExternalMetadataValues: a column a folder gives a default counts as filled), how many terms a label lookup
-// returns (TaskRunner.2 SetMetadataValueForTaxonomy) and how values reach the library (TaskRunner.28
+// returns (TaskRunner.TaxonomyAndContentType SetMetadataValueForTaxonomy) and how values reach the library (TaskRunner.FieldsAndBusinessData
 // SetMetadataValueForBDC: GetApiMode), through SharePoint's client library (in this build the stand-in in
 // stubs/Microsoft.SharePoint.Client).
 using System;

@@ -1,5 +1,5 @@
 // What the runner's file steps ask of the target library, missing from the first commit and written from their callers
-// (TaskRunner.6 FileImportProcess, CaptureVideoSet, FileUpdateProcess, DropOffLibraryImportProcess): whether items
+// (TaskRunner.FileImportProcess FileImportProcess, CaptureVideoSet, FileUpdateProcess, DropOffLibraryImportProcess): whether items
 // wait for approval, whether it is an external or a large list, whether it is the drop-off library, the check-in
 // comment left on its files, and the folder a dropped file is routed to (TargetWeb.GetFolder) with the file made there.
 using System;
@@ -35,7 +35,7 @@ namespace Pelvera.SharePoint.Lists
         }
 
         /// <summary>Whether the library is the web's drop-off library (the runner bypasses its caches for it:
-        /// TaskRunner.15).</summary>
+        /// TaskRunner.TargetConnectAndMigration).</summary>
         public bool IsDropOffLibrary()
         {
             return IsCacheBypassed;

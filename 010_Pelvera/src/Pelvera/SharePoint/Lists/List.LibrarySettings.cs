@@ -1,6 +1,6 @@
 // What the task's target library settings file records of a library and its fields (missing from the first commit),
 // written from its caller TaskLibrariesManager.Add (the project file names the library TargetList and its field
-// TargetField there; TaskRunner.20 hands it each ListDetailsCache of the run): the library's title, URLs, id, default
+// TargetField there; TaskRunner.ConstructorsAndPhases hands it each ListDetailsCache of the run): the library's title, URLs, id, default
 // content type and that content type's fields, and of each field its id, its definition and whether the task maps a
 // source value to it. Also whether the library publishes what is imported at once (TaskRunner.ReviewApprovalSettings
 // picks its forced approval message by it). Over SharePoint's client library (in this build the stand-in in

@@ -1,4 +1,4 @@
-// The destination library of an import task as the runner names it (TaskRunner.12: Pelvera.SharePoint.Lists.List; its
+// The destination library of an import task as the runner names it (TaskRunner.MetadataRuleRows: Pelvera.SharePoint.Lists.List; its
 // _list) and as ListDetailsCache reads it, and the library's fields (missing from the first commit): a task's target
 // library with the fields its mapping is checked against, over SharePoint's client library (in this build the stand-in
 // in stubs/Microsoft.SharePoint.Client).
@@ -26,7 +26,7 @@ namespace Pelvera.SharePoint.Lists
         /// <summary>The web the library was found in (TargetWeb.RetrieveListReference and its kin).</summary>
         public TargetWeb Web { get; internal set; }
 
-        // The web under the names the runner's versions ask for it (TaskRunner.2-4, 13, 28: site, owner, provider …).
+        // The web under the names the runner's versions ask for it (TaskRunner.TaxonomyAndContentType, CreatedByAndFolderApproval, FolderSystemMetadata, FileImportConditions, FieldsAndBusinessData: site, owner, provider …).
         public TargetWeb GetWeb() { return Web; }
         public TargetWeb GetParentWeb() { return Web; }
         public TargetWeb GetSite() { return Web; }
@@ -39,7 +39,7 @@ namespace Pelvera.SharePoint.Lists
             return Web.TargetWebURL;
         }
 
-        /// <summary>The web under the name TaskRunner.15 reads its URL by.</summary>
+        /// <summary>The web under the name TaskRunner.TargetConnectAndMigration reads its URL by.</summary>
         public TargetWeb ParentList => Web;
 
         /// <summary>The server-relative URL of the library's web ("/" for a root web).</summary>
@@ -79,7 +79,7 @@ namespace Pelvera.SharePoint.Lists
             return GetOrCreateFolder(folderName, relativeUrl, checkExistence);
         }
 
-        /// <summary>The key the run's library caches are kept under (TaskRunner.15 adds them by ServerRelativeUrl,
+        /// <summary>The key the run's library caches are kept under (TaskRunner.TargetConnectAndMigration adds them by ServerRelativeUrl,
         /// TaskRunner.Main reads them by Url).</summary>
         public string Url => ServerRelativeUrl;
 
@@ -97,7 +97,7 @@ namespace Pelvera.SharePoint.Lists
             return Web.RequestManager;
         }
 
-        // The library under the call forms TaskRunner.23 uses (DestinationList).
+        // The library under the call forms TaskRunner.FileAndUpdateProcess uses (DestinationList).
         public string GetPath() { return GetUrl(); }
         public bool IsVersioningEnabled() { return _list.EnableVersioning; }
         public string DestinationLocation => GetUrl();
@@ -109,7 +109,7 @@ namespace Pelvera.SharePoint.Lists
             return SiteRelativeUrl;
         }
 
-        /// <summary>The library's fields (TaskRunner.28 names them so).</summary>
+        /// <summary>The library's fields (TaskRunner.FieldsAndBusinessData names them so).</summary>
         public ReadOnlyCollection<ListField> GetFields()
         {
             return Fields;
@@ -205,7 +205,7 @@ namespace Pelvera.SharePoint.Lists
         /// <summary>The library's client context.</summary>
         internal SP.ClientContext ClientContext => (SP.ClientContext)_list.Context;
 
-        /// <summary>The library's web under the name TaskRunner.6 asks for its server version, connection and users by.</summary>
+        /// <summary>The library's web under the name TaskRunner.FileImportProcess asks for its server version, connection and users by.</summary>
         public TargetWeb Ctx => Web;
 
         /// <summary>The name under which the task's library activities (columns read, content types read) are recorded.</summary>
@@ -225,7 +225,7 @@ namespace Pelvera.SharePoint.Lists
         }
 
         /// <summary>
-        /// The library's URL as the runner holds it beside its entries' destinations, which are full URLs (TaskRunner.15
+        /// The library's URL as the runner holds it beside its entries' destinations, which are full URLs (TaskRunner.TargetConnectAndMigration
         /// strips it from a destination to find the folders below the library, compares the two, and keeps it as the
         /// previous destination): the full URL of its root folder, without a trailing slash.
         /// </summary>

@@ -1,5 +1,5 @@
 // A choice field's new choices (missing from the first commit), written from its caller: TaskRunner's
-// UpdateChoicesFields (TaskRunner.Added.Messages, called by EndMigrationProcess, TaskRunner.20) adds the values a run's
+// UpdateChoicesFields (TaskRunner.Added.Messages, called by EndMigrationProcess, TaskRunner.ConstructorsAndPhases) adds the values a run's
 // items gave a choice field to its choices. Over SharePoint's client library (in this build the stand-in in
 // stubs/Microsoft.SharePoint.Client).
 using System;

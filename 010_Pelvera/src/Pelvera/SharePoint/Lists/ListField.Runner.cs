@@ -1,4 +1,4 @@
-// What the runner reads of a target library's field (TaskRunner.2, 5, 28 name it Field or Fields, the first commit's
+// What the runner reads of a target library's field (TaskRunner.TaxonomyAndContentType, FieldValueAssignment, FieldsAndBusinessData name it Field or Fields, the first commit's
 // ListDetailsCache ListField; the project file points those names here), missing from the first commit and written
 // from those callers: its names, its list, whether it is required and its default, and for a managed-metadata field
 // its term set, anchor, hidden note field, whether it takes new terms, and the lookup of a term by its label, through

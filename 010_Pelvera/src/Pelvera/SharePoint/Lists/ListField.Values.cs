@@ -1,9 +1,9 @@
 // What the runner's metadata steps ask of a target library's field beyond ListField.Runner.cs (missing from the first
-// commit), written from those callers: the managed-metadata mode and the creation of missing terms (TaskRunner.2
-// SetMetadataValueForTaxonomy, CreateUnavailableTermUsingRom), the choice check (TaskRunner.5 UpdateChoiceFields),
+// commit), written from those callers: the managed-metadata mode and the creation of missing terms (TaskRunner.TaxonomyAndContentType
+// SetMetadataValueForTaxonomy, CreateUnavailableTermUsingRom), the choice check (TaskRunner.FieldValueAssignment UpdateChoiceFields),
 // an external-data (BusinessData) field's entity, display and identifier columns, related columns and the lookup of
-// its entity instances (TaskRunner.2 Resolve, TaskRunner.28 SetMetadataValueForBDC), and the local cache of a lookup
-// field over a large list (TaskRunner.28 ValidateFieldsForLocalCaching, PerformLocalCaching), through SharePoint's
+// its entity instances (TaskRunner.TaxonomyAndContentType Resolve, TaskRunner.FieldsAndBusinessData SetMetadataValueForBDC), and the local cache of a lookup
+// field over a large list (TaskRunner.FieldsAndBusinessData ValidateFieldsForLocalCaching, PerformLocalCaching), through SharePoint's
 // client library (in this build the stand-in in stubs/Microsoft.SharePoint.Client).
 using System;
 using System.Collections.Generic;

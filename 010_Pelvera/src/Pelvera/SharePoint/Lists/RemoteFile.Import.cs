@@ -1,8 +1,8 @@
 // What the runner's file steps do to a file of the target library beyond uploading it, missing from the first commit
 // and written from their callers: the field values collected for the file read back and written to its list item
-// (TaskRunner.6 FileUpdateProcess, DropOffLibraryImportProcess), its version after the import, a video's embed code,
-// source and video set (TaskRunner.6 FileImportProcess, CaptureVideoSet), removing a routed file from the drop-off
-// library, and the upload under the drop-off step's names (TaskRunner.7 DropOffLibraryFileImportProcess), over
+// (TaskRunner.FileImportProcess FileUpdateProcess, DropOffLibraryImportProcess), its version after the import, a video's embed code,
+// source and video set (TaskRunner.FileImportProcess FileImportProcess, CaptureVideoSet), removing a routed file from the drop-off
+// library, and the upload under the drop-off step's names (TaskRunner.FileOperations DropOffLibraryFileImportProcess), over
 // SharePoint's client library (in this build the stand-in in stubs/Microsoft.SharePoint.Client).
 using System;
 using System.Collections.Generic;

@@ -1,5 +1,5 @@
-// What the file metadata rule reads of the file being imported (missing from the first commit): TaskRunner.11's
-// PrepareMetadataRule (MetadataObject, the project file points that name and FileMetadataObject here; TaskRunner.13
+// What the file metadata rule reads of the file being imported (missing from the first commit): TaskRunner.MetadataRuleTables's
+// PrepareMetadataRule (MetadataObject, the project file points that name and FileMetadataObject here; TaskRunner.FileImportConditions
 // hands it the RemoteFile it uploads to) asks whether the file is in the library, when it was last changed there and
 // under which address the run's imported items keep it.
 using System;
@@ -32,7 +32,7 @@ namespace Pelvera.SharePoint.Lists
             return modified is DateTime ? (DateTime)modified : File.TimeLastModified;
         }
 
-        /// <summary>The file's full URL: the destination key of the run's imported items (TaskRunner.13 finds them by
+        /// <summary>The file's full URL: the destination key of the run's imported items (TaskRunner.FileImportConditions finds them by
         /// DestinationLocation).</summary>
         public string SourcePath()
         {

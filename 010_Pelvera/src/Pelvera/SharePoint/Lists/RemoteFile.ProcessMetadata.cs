@@ -1,4 +1,4 @@
-// A target file in the runner's metadata-update pass (missing from the first commit), written from TaskRunner.23:
+// A target file in the runner's metadata-update pass (missing from the first commit), written from TaskRunner.FileAndUpdateProcess:
 // Update writes the field values staged for an uploaded file to its list item (SetProcessMetadata) before it checks the
 // file in, and FileProcess names the holder of a file whose upload was blocked (LockedBy). Over SharePoint's client
 // library (in this build the stand-in in stubs/Microsoft.SharePoint.Client).

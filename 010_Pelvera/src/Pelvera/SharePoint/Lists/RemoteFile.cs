@@ -1,5 +1,5 @@
 // A file of an import task's target library as the runner handles it (missing from the first commit): the file model
-// of the runner's versions (TaskRunner.6 VPFile, TaskRunner.7 File; the project file and TaskRunner.7 point those
+// of the runner's versions (TaskRunner.FileImportProcess VPFile, TaskRunner.FileOperations File; the project file and TaskRunner.FileOperations point those
 // names here), written from those callers: where it is, uploading its content, check-out and check-in, renaming and
 // deleting, and the field values staged to go with an upload, over SharePoint's client library (in this build the stand-in in stubs/Microsoft.SharePoint.Client).
 using System;
@@ -28,7 +28,7 @@ namespace Pelvera.SharePoint.Lists
             return List;
         }
 
-        /// <summary>The file's web (TaskRunner.6 asks it for the server version and the connection).</summary>
+        /// <summary>The file's web (TaskRunner.FileImportProcess asks it for the server version and the connection).</summary>
         public TargetWeb Ctx => List.Web;
 
         private SP.ClientContext ClientContext => List.ClientContext;
@@ -55,7 +55,7 @@ namespace Pelvera.SharePoint.Lists
             }
         }
 
-        // The file under the call forms TaskRunner.23 (ClientFile) and Main (FileRemoteDAO) use.
+        // The file under the call forms TaskRunner.FileAndUpdateProcess (ClientFile) and Main (FileRemoteDAO) use.
         public string GetPath() { return Path; }
         public override string GetUrl() { return Path; }
         public Pelvera.SharePoint.Remoting.RequestManagement.SPRequestManager GetRequestManager() { return List.Web.RequestManager; }

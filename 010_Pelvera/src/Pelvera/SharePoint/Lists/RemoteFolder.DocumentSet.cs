@@ -1,8 +1,8 @@
 // A target folder as a document set, and the writing of a folder's field values in the metadata-update pass (missing
-// from the first commit), written from the runner's callers: TaskRunner.22 creates a folder as a document set
+// from the first commit), written from the runner's callers: TaskRunner.FolderProcess creates a folder as a document set
 // (CreateRemoteDocumentSet) or stages the column defaults that apply where a new folder goes (AddDefaultProperties);
-// TaskRunner.17 asks a document-set folder whether and how its version is captured after its files are imported (DocSet);
-// TaskRunner.23 writes a folder's staged values (SetProcessMetadata). Over SharePoint's client library (in this build
+// TaskRunner.ImportProcess asks a document-set folder whether and how its version is captured after its files are imported (DocSet);
+// TaskRunner.FileAndUpdateProcess writes a folder's staged values (SetProcessMetadata). Over SharePoint's client library (in this build
 // the stand-in in stubs/Microsoft.SharePoint.Client).
 using System;
 using System.Collections.Generic;

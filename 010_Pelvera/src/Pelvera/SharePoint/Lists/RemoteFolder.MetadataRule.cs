@@ -1,5 +1,5 @@
-// What the folder metadata rule reads of the folder being imported (missing from the first commit): TaskRunner.12's
-// PrepareMetadataRule (FileMapping, the project file points that name here; TaskRunner.14 hands it the RemoteFolder
+// What the folder metadata rule reads of the folder being imported (missing from the first commit): TaskRunner.MetadataRuleRows's
+// PrepareMetadataRule (FileMapping, the project file points that name here; TaskRunner.FolderImportConditions hands it the RemoteFolder
 // it imports to) asks whether the folder was imported, when it was written and created in the library, and under
 // which address the run's imported items keep it, under the names of the runner's other version.
 using System;
@@ -18,7 +18,7 @@ namespace Pelvera.SharePoint.Lists
         /// <summary>When the folder was created in the library (its first import).</summary>
         public DateTime sourceCreatedTime => LoadedFolder().TimeCreated;
 
-        /// <summary>The folder's full URL: the destination key of the run's imported items (TaskRunner.22 adds them by GetUrl).</summary>
+        /// <summary>The folder's full URL: the destination key of the run's imported items (TaskRunner.FolderProcess adds them by GetUrl).</summary>
         public string destinationItemPath => GetUrl();
 
         private SP.Folder LoadedFolder()

@@ -1,6 +1,6 @@
 // A folder of an import task's target library as the runner handles it (missing from the first commit): the one folder
-// model of the runner's versions (TaskRunner.15 Folder, TaskRunner.17 RemoteObjects.RemoteFolder, TaskRunner.22
-// XPlicaFolder, TaskRunner.27 RemoteFolder; the project file points those names here), written from those callers:
+// model of the runner's versions (TaskRunner.TargetConnectAndMigration Folder, TaskRunner.ImportProcess RemoteObjects.RemoteFolder, TaskRunner.FolderProcess
+// XPlicaFolder, TaskRunner.RequestHandlers RemoteFolder; the project file points those names here), written from those callers:
 // where it is, whether it exists, creating it (with a content type), and the field values (system dates and users)
 // written to its list item, over SharePoint's client library (in this build the stand-in in
 // stubs/Microsoft.SharePoint.Client).
@@ -38,7 +38,7 @@ namespace Pelvera.SharePoint.Lists
 
         public string Name => _serverRelativeUrl.Substring(_serverRelativeUrl.LastIndexOf('/') + 1);
 
-        // The folder under the names TaskRunner.14 reads it by (SPLibrary).
+        // The folder under the names TaskRunner.FolderImportConditions reads it by (SPLibrary).
         public string FolderUrl => GetUrl();
         public string FolderLeafName => Name;
         public TargetWeb MetadataReader => List.Web;

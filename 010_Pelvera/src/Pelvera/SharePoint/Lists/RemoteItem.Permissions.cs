@@ -1,7 +1,7 @@
 // How the runner's permission mapping reaches the web and the list item of the file or folder it assigns permissions to
-// (missing from the first commit), written from its callers: TaskRunner.8 (GetSystemUserIDFromMapping: the library's
+// (missing from the first commit), written from its callers: TaskRunner.UserMappingAndNtfsPermissions (GetSystemUserIDFromMapping: the library's
 // ConnectionDetails; GetNTFSPermissionsAndAssign: a folder's FolderPath and a file's or folder's ConnectionDetails) and
-// TaskRunner.9 (GetSharePermissionsAndAssign: the item's RelativeUrl and GetOwnerSiteOrWeb). The web is the one the
+// TaskRunner.SharePermissionsAndRoles (GetSharePermissionsAndAssign: the item's RelativeUrl and GetOwnerSiteOrWeb). The web is the one the
 // library was found in (TargetWeb).
 namespace Pelvera.SharePoint.Lists
 {

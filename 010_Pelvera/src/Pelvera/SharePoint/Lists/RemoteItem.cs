@@ -1,6 +1,6 @@
 // What a file and a folder of a target library share as the runner hands them between its steps (missing from the
-// first commit): the item being imported under the names of the runner's versions (TaskRunner.2, 28 RemoteObject,
-// TaskRunner.5 RemoteObjectDetails, TaskRunner.Main DocitFileInfo; the project file and those files point the names
+// first commit): the item being imported under the names of the runner's versions (TaskRunner.TaxonomyAndContentType, FieldsAndBusinessData RemoteObject,
+// TaskRunner.FieldValueAssignment RemoteObjectDetails, TaskRunner.Main DocitFileInfo; the project file and those files point the names
 // here). The steps tell files from folders by the item's type (RemoteFile, RemoteFolder).
 namespace Pelvera.SharePoint.Lists
 {
@@ -18,7 +18,7 @@ namespace Pelvera.SharePoint.Lists
         /// <summary>The library's web (TaskRunner.Main: Site).</summary>
         public TargetWeb Site => List.Web;
 
-        /// <summary>The library (TaskRunner.23: GetStrategies; TaskRunner.4: GetListDetails).</summary>
+        /// <summary>The library (TaskRunner.FileAndUpdateProcess: GetStrategies; TaskRunner.FolderSystemMetadata: GetListDetails).</summary>
         public List GetStrategies()
         {
             return List;
@@ -34,7 +34,7 @@ namespace Pelvera.SharePoint.Lists
             return List.Web;
         }
 
-        /// <summary>The item's full URL (TaskRunner.13: DestinationLocation).</summary>
+        /// <summary>The item's full URL (TaskRunner.FileImportConditions: DestinationLocation).</summary>
         public string DestinationLocation => GetUrl();
 
         /// <summary>The item's full URL.</summary>

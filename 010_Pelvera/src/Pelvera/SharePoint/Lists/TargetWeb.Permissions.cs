@@ -1,7 +1,7 @@
 // What the runner's permission mapping asks of the destination web (missing from the first commit), written from its
-// callers: TaskRunner.8 (GetSystemUserIDFromMapping resolves mapped users, GetNTFSPermissionsAndAssign reads the web as
-// the item's ConnectionDetails and checks permission levels), TaskRunner.9 (share permissions, site groups, the
-// connecting site's URL for the list-rights check and the site users service) and TaskRunner.15 (the web's location
+// callers: TaskRunner.UserMappingAndNtfsPermissions (GetSystemUserIDFromMapping resolves mapped users, GetNTFSPermissionsAndAssign reads the web as
+// the item's ConnectionDetails and checks permission levels), TaskRunner.SharePermissionsAndRoles (share permissions, site groups, the
+// connecting site's URL for the list-rights check and the site users service) and TaskRunner.TargetConnectAndMigration (the web's location
 // is checked before the library is looked up), over SharePoint's client library (in this build the stand-in in
 // stubs/Microsoft.SharePoint.Client).
 using System.Globalization;
@@ -12,7 +12,7 @@ namespace Pelvera.SharePoint.Lists
 {
     public partial class TargetWeb
     {
-        /// <summary>The web's client context (TaskRunner.8 reads it from the item's ConnectionDetails).</summary>
+        /// <summary>The web's client context (TaskRunner.UserMappingAndNtfsPermissions reads it from the item's ConnectionDetails).</summary>
         public SP.ClientContext ClientContext => Context;
 
         /// <summary>The URL of the site the task connected to, where the site-level services are asked.</summary>
@@ -21,7 +21,7 @@ namespace Pelvera.SharePoint.Lists
             return TargetWebURL;
         }
 
-        /// <summary>Reads the web at its URL; a web that cannot be read throws, which TaskRunner.15 reports as a library
+        /// <summary>Reads the web at its URL; a web that cannot be read throws, which TaskRunner.TargetConnectAndMigration reports as a library
         /// that does not exist in the target site.</summary>
         public string GetValidLocation()
         {

@@ -1,7 +1,7 @@
 // What the runner's metadata steps ask of the target web beyond TargetWeb.cs (missing from the first commit), written
-// from those callers: the managed-metadata term lookup with its cache of the run (TaskRunner.2
+// from those callers: the managed-metadata term lookup with its cache of the run (TaskRunner.TaxonomyAndContentType
 // SetMetadataValueForTaxonomy: GetTermByLabel, GetCachedTerm, RefreshTermCache, AddTermToCache) and the users that
-// values name (TaskRunner.5 AssignMappingValue: GetUserID; TaskRunner.28 GetAudienceCompiledValue: ResolveUser),
+// values name (TaskRunner.FieldValueAssignment AssignMappingValue: GetUserID; TaskRunner.FieldsAndBusinessData GetAudienceCompiledValue: ResolveUser),
 // through SharePoint's client library (in this build the stand-in in stubs/Microsoft.SharePoint.Client).
 using System;
 using System.Collections.Generic;

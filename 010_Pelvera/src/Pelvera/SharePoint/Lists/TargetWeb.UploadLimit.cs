@@ -1,4 +1,4 @@
-// The upload-limit check TaskRunner.13 makes on a SharePoint Online destination before it uploads a file (missing from
+// The upload-limit check TaskRunner.FileImportConditions makes on a SharePoint Online destination before it uploads a file (missing from
 // the first commit). SharePoint's client library tells no upload limit of the service, and no operation of the
 // program's server services (036/037) does: no limit is known, so none is violated; a file the server will not take
 // fails its upload, which the upload step logs.

@@ -1,5 +1,5 @@
 // The web of an import task's destination as the runner holds it (_web, missing from the first commit), written from
-// its callers (TaskRunner.12, 13, 15, 16, 22): the web that SPRequestManager.RetrieveWebReference found through 032's
+// its callers (TaskRunner.MetadataRuleRows, FileImportConditions, TargetConnectAndMigration, LibraryProcess, FolderProcess): the web that SPRequestManager.RetrieveWebReference found through 032's
 // sign-in (SPWeb), its client context, its server's version and the destination library looked up in it (List).
 using System;
 using Pelvera.SharePoint.Remoting;
@@ -44,13 +44,13 @@ namespace Pelvera.SharePoint.Lists
         /// <summary>The web's client context.</summary>
         public SP.ClientContext Context => _context ?? (_context = RequestManager.CreateClientContext(TargetWebURL));
 
-        /// <summary>The web's client context (TaskRunner.9).</summary>
+        /// <summary>The web's client context (TaskRunner.SharePermissionsAndRoles).</summary>
         public SP.ClientContext GetClientContext()
         {
             return Context;
         }
 
-        /// <summary>The web's permission level of the given name (TaskRunner.9 gives it to mapped users).</summary>
+        /// <summary>The web's permission level of the given name (TaskRunner.SharePermissionsAndRoles gives it to mapped users).</summary>
         public SP.RoleDefinition GetRoleDefinition(string roleName)
         {
             SP.RoleDefinition role = Context.Web.RoleDefinitions.GetByName(roleName);
@@ -70,19 +70,19 @@ namespace Pelvera.SharePoint.Lists
             return GetServer();
         }
 
-        /// <summary>The web's server version (TaskRunner.27).</summary>
+        /// <summary>The web's server version (TaskRunner.RequestHandlers).</summary>
         public SPVersion ServerInfo => GetServer();
 
         /// <summary>The web's server version (TaskRunner.Main).</summary>
         public SPVersion Version => GetServer();
 
-        /// <summary>The web's server version (TaskRunner.6 reads its family).</summary>
+        /// <summary>The web's server version (TaskRunner.FileImportProcess reads its family).</summary>
         public SPVersion ServerVersion => GetServer();
 
         /// <summary>The web's server-relative URL.</summary>
         public string ServerRelativeUrl => _web.ServerRelativeUrl;
 
-        /// <summary>The server's major version, which sets what names and lengths it accepts (TaskRunner.14).</summary>
+        /// <summary>The server's major version, which sets what names and lengths it accepts (TaskRunner.FolderImportConditions).</summary>
         public int CompatibilityLevel => GetMajorVersionNumber();
 
         public int GetMajorVersionNumber()
@@ -158,7 +158,7 @@ namespace Pelvera.SharePoint.Lists
             return GetSystemUserIDFromName(userName, queryType, ref userIdentity);
         }
 
-        /// <summary>The same lookup under the markers its caller (TaskRunner.9's IsUserOrGroupExist) tells failures by:
+        /// <summary>The same lookup under the markers its caller (TaskRunner.SharePermissionsAndRoles's IsUserOrGroupExist) tells failures by:
         /// Resources.NOTEXIST for a name the site cannot resolve, Resources.UNKNOWNERROR for any other failure.</summary>
         public string GetUserIdentity(string userName, UserIDQueryType queryType, ref string assignedUserName)
         {
@@ -198,7 +198,7 @@ namespace Pelvera.SharePoint.Lists
         }
     }
 
-    /// <summary>The server version of a client context under the call form the runner uses (TaskRunner.12:
+    /// <summary>The server version of a client context under the call form the runner uses (TaskRunner.MetadataRuleRows:
     /// Context.GetServerMajorVersion()).</summary>
     public static class ClientContextExtensions
     {
@@ -212,8 +212,8 @@ namespace Pelvera.SharePoint.Lists
 
 namespace Pelvera.SharePoint.Remoting
 {
-    /// <summary>The server version's family and major version under the call forms the runner uses (TaskRunner.22:
-    /// GetServer().GetVersionFamily(), TaskRunner.28: GetServerVersion().GetMajorVersion()).</summary>
+    /// <summary>The server version's family and major version under the call forms the runner uses (TaskRunner.FolderProcess:
+    /// GetServer().GetVersionFamily(), TaskRunner.FieldsAndBusinessData: GetServerVersion().GetMajorVersion()).</summary>
     public static class SPVersionExtensions
     {
         public static SPVersionFamily GetVersionFamily(this SPVersion version)

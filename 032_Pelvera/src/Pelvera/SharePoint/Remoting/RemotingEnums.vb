@@ -387,10 +387,10 @@ Namespace Pelvera.SharePoint.Remoting
         OSPS2007 = SharePoint2007
         MOSSOrEarlier = SharePoint2007
         SharePoint2010RTM = SharePoint2010
-        ' The names the importer's runner (010 TaskRunner.22) compares a server's family with.
+        ' The names the importer's runner (010 TaskRunner.FolderProcess) compares a server's family with.
         VERSION_FAMILY_12 = SharePoint2007
         VERSION_FAMILY_14 = SharePoint2010
-        ' Two more families the importer's runner (010 TaskRunner.23) checks out a file for before its upload; no server
+        ' Two more families the importer's runner (010 TaskRunner.FileAndUpdateProcess) checks out a file for before its upload; no server
         ' this model connects to reports them, so the metadata-update pass (Update) checks the file out instead.
         CheckOutEnabledLibrary = 6
         Unversioned = 7

@@ -245,7 +245,7 @@ namespace Pelvera.Dockit.Importing.Model
         public const string COL_CREATE_ROOT_FOLDER = "COL_CREATE_ROOT_FOLDER";
         public const string COL_CREATE_TOP_LEVEL_FOLDER = "COL_CREATE_TOP_LEVEL_FOLDER";
         public const string COL_CREATE_UNAVAILABLE_FOLDERS = "COL_CREATE_UNAVAILABLE_FOLDERS";
-        // The items file (ItemsToImport.Save) is the runner's entry list (TaskRunner.20, .14): its header takes the runner's names.
+        // The items file (ItemsToImport.Save) is the runner's entry list (TaskRunner.ConstructorsAndPhases, .FolderImportConditions): its header takes the runner's names.
         public const string COL_DESTINATION_PATH = ProcessManagement.StringResource.DestinationUrlColumnName;
         public const string COL_DO_NOT_IMPORT_ANY_CONTENT = "COL_DO_NOT_IMPORT_ANY_CONTENT";
         public const string COL_FAVORITE_LOCATION = "COL_FAVORITE_LOCATION";
@@ -294,7 +294,7 @@ namespace Pelvera.Dockit.Importing.Model
         public const string SUBJCT_GENERAL_ERROR = "SUBJCT_GENERAL_ERROR";
         public const string SUBJCT_METADATA_ERROR = "SUBJCT_METADATA_ERROR";
         public const string SUBJCT_READ_EXCEPTION = "SUBJCT_READ_EXCEPTION";
-        // The type whose items file (TaskSettingsCSVFile) the runner reads as its entries (TaskRunner.20).
+        // The type whose items file (TaskSettingsCSVFile) the runner reads as its entries (TaskRunner.ConstructorsAndPhases).
         public const string TASK_COMMAND_LINE = ProcessManagement.TaskTypeValue.DocumentMigration;
         public const string TASK_SHAREPOINT1013 = "TASK_SHAREPOINT1013";
         public const string TRAVERSAL_ALL = "TRAVERSAL_ALL";

@@ -1,5 +1,5 @@
 // The task's metadata and column-mapping choices as DocKIT's mapping settings (020's MappingSettings: MetadataSettings
-// and ColumnMapping), missing from the first commit and written from their caller: TaskRunner.21 (RunTask) builds the
+// and ColumnMapping), missing from the first commit and written from their caller: TaskRunner.RunAndCancelTask (RunTask) builds the
 // run's _mappingSettings from them, which the runner's steps read (system dates and users, approval status,
 // content types, mapped columns).
 using Pelvera.DocKIT.Controls;
@@ -15,7 +15,7 @@ namespace Pelvera.Dockit.Importing.Model
             Metadata metadata = MappingMetadata;
             MetadataSettings settings = new MetadataSettings();
             // The task names no file or folder names: items keep their own (with no name and no alternate, the
-            // runner's default naming, TaskRunner.12 and 13, takes the item's name).
+            // runner's default naming, TaskRunner.MetadataRuleRows and FileImportConditions, takes the item's name).
             settings.AlternateFileName = string.Empty;
             settings.AlternateFolderName = string.Empty;
             settings.FileContentTypeOption = metadata.FileContentTypeOption;

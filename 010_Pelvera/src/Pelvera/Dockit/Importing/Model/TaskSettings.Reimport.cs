@@ -6,7 +6,7 @@ using Pelvera.Windows.Application.Logging;
 namespace Pelvera.Dockit.Importing.Model
 {
     /// <summary>
-    /// What the runner (TaskRunner.16, 19, 20, 24) reads of a re-import: the entries of the task's re-import item list
+    /// What the runner (TaskRunner.LibraryProcess, InventoryProcess, ConstructorsAndPhases, HelpersAndEvaluate) reads of a re-import: the entries of the task's re-import item list
     /// (ReimportCollection, counted by GetReimportRowCount) and, entry by entry, the source paths and results that the
     /// earlier run's activity log holds for it. The bodies are those of the other versions' copies of these methods:
     /// GetReimportRowCount is App/Models/ImportJob.LoadRowCacheFromFile and Export/Data/ImportJob.CountRecords (010,

@@ -55,17 +55,17 @@ namespace Pelvera.Dockit.Importing.Model
 
         public string ContentSheetName { get; set; } = string.Empty;
 
-        /// <summary>The content workbook as a run opens it when it is an Excel file (TaskRunner.16, 19).</summary>
+        /// <summary>The content workbook as a run opens it when it is an Excel file (TaskRunner.LibraryProcess, InventoryProcess).</summary>
         public Pelvera.Windows.Application.Data.OpenXmlManager Manager { get; set; }
 
-        /// <summary>The content file as a run opens it when it is text (TaskRunner.16 opens both and closes them at the end).</summary>
+        /// <summary>The content file as a run opens it when it is text (TaskRunner.LibraryProcess opens both and closes them at the end).</summary>
         public System.IO.Stream Stream { get; set; }
 
         public System.IO.StreamReader Reader { get; set; }
 
         /// <summary>
         /// Checks the content file (and its sheet) that the run reads its items from. A text file (.csv, .txt) is
-        /// checked by the program's own reader of delimited files, as the run pages it (TaskRunner.16), its header and
+        /// checked by the program's own reader of delimited files, as the run pages it (TaskRunner.LibraryProcess), its header and
         /// first row then standing as the content page; a workbook goes through the OLE DB check.
         /// </summary>
         public bool IsValidContentTable()

@@ -1,7 +1,7 @@
 // Members of TaskRunner that its callers use and that no file of the first commit holds (missing from the first
 // commit), written from those callers: the messages PrepareProcess (TaskRunner.Main) builds from an item's default and
 // custom field values (errors, missing mandatory fields, warnings), and the choices that EndMigrationProcess
-// (TaskRunner.20) adds to the target libraries' choice fields at the end of a run.
+// (TaskRunner.ConstructorsAndPhases) adds to the target libraries' choice fields at the end of a run.
 using System;
 using System.Collections.Generic;
 using System.Collections.Specialized;
@@ -16,7 +16,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
     public partial class TaskRunner
     {
         /// <summary>The errors of an item's field values: those its default fields ended with (Error), and the messages of its
-        /// custom fields whose mandatory value is not what failed (TaskRunner.5 leaves them in MetadataValue). Empty when
+        /// custom fields whose mandatory value is not what failed (TaskRunner.FieldValueAssignment leaves them in MetadataValue). Empty when
         /// there are none.</summary>
         private string SetErrorMessage(List<FieldValues> defaultFields, List<FieldValues> customFields)
         {
@@ -30,7 +30,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
         /// <summary>The mandatory values an item lacks: its custom fields whose mandatory value failed, and the library's
         /// required fields that no column maps and that neither the library nor the item's folder gives a default
-        /// (TaskRunner.5's rule: with a content type only its required columns count; a folder without one is not checked;
+        /// (TaskRunner.FieldValueAssignment's rule: with a content type only its required columns count; a folder without one is not checked;
         /// the hidden note fields of managed-metadata fields are left out). Empty when nothing is missing.</summary>
         private string SetMandatoryFieldErrorMessage(ListDetails list, RemoteItem item, RemoteFolder parentFolder,
             List<ListField> unmappedRequiredFields, DocumentSetRemoteDAO contentType, List<FieldValues> customFields, List<string> taxonomyNoteFields)

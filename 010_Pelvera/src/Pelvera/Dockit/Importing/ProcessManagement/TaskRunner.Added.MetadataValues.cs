@@ -1,7 +1,7 @@
-// The runner's value of a mapped column (missing from the first commit), written from its caller TaskRunner.5
+// The runner's value of a mapped column (missing from the first commit), written from its caller TaskRunner.FieldValueAssignment
 // AssignMetadataValues: the mapping's source as its type names it (TaskConstants: a metadata column of the item, a
 // file or folder property, a specified value or a function), beside the other steps that read the same sources
-// (TaskRunner.2 AssignContentType, ListDetailsCache's column kinds). Also the server service's answers for the term and
+// (TaskRunner.TaxonomyAndContentType AssignContentType, ListDetailsCache's column kinds). Also the server service's answers for the term and
 // external-data calls that no operation of the server services (036/037) serves in the form the runner calls them.
 using System;
 using System.Collections.Generic;

@@ -1,4 +1,4 @@
-// The id of a site group as TaskRunner.9's IsSharePointGroup reads it (group.GetID(), parsed as a number), missing from
+// The id of a site group as TaskRunner.SharePermissionsAndRoles's IsSharePointGroup reads it (group.GetID(), parsed as a number), missing from
 // the first commit; the group is the one TargetWeb.GetGroup finds in SharePoint's client library.
 using System.Globalization;
 using SP = Microsoft.SharePoint.Client;

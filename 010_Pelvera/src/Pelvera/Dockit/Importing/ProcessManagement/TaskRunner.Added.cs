@@ -1,9 +1,9 @@
 // Members of TaskRunner that its callers use and that no file of the first commit holds, written from those callers:
 // the ITaskRunner/ICheckSumUpdater members that the UI (027 TaskProgressForm, MoveItemsDialog) and the settings model
 // (TaskValidator.CheckSumUpdater) call, the validation-activity record that RunTask and the activity log update, and
-// the log and rule-table names of TaskRunner.12 and the run's own log captions (placeholders holding their own names,
+// the log and rule-table names of TaskRunner.MetadataRuleRows and the run's own log captions (placeholders holding their own names,
 // BUILD.md; only the separators that the code splits and filters by have their plain values), and the file and folder
-// properties that the metadata rules and mappings read (TaskRunner.3, 4, 12, 13, 25).
+// properties that the metadata rules and mappings read (TaskRunner.CreatedByAndFolderApproval, FolderSystemMetadata, MetadataRuleRows, FileImportConditions, SolveFormula).
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -18,10 +18,10 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 {
     public partial class TaskRunner
     {
-        /// <summary>The task-type names TaskRunner.17 compares the task's type with.</summary>
+        /// <summary>The task-type names TaskRunner.ImportProcess compares the task's type with.</summary>
         private readonly TaskTypeNames _settings = new TaskTypeNames();
 
-        /// <summary>A business data record found for a field's content, kept by the content (TaskRunner.28).</summary>
+        /// <summary>A business data record found for a field's content, kept by the content (TaskRunner.FieldsAndBusinessData).</summary>
         internal class LobIDCache
         {
             internal LobIDCache(string compiledValue, Pelvera.XPlica.Exporting.XPlicaListManagement12.LobSystemDetails details)
@@ -35,7 +35,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             internal Pelvera.XPlica.Exporting.XPlicaListManagement12.LobSystemDetails Details { get; }
         }
 
-        #region Log captions of the run (TaskRunner.21)
+        #region Log captions of the run (TaskRunner.RunAndCancelTask)
         private const string PROCESS_MANAGER = nameof(PROCESS_MANAGER);
         private const string TASK_NAME_UC = nameof(TASK_NAME_UC);
         private const string CREDENTIAL = nameof(CREDENTIAL);
@@ -65,7 +65,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         private const string ReimportFailedFileName = nameof(ReimportFailedFileName);
         #endregion
 
-        #region Names of TaskRunner.12 (log entries, rule-table columns, filter fragments)
+        #region Names of TaskRunner.MetadataRuleRows (log entries, rule-table columns, filter fragments)
         private const string _EventIdentifier_Information = nameof(_EventIdentifier_Information);
         private const string _EventIdentifier_Warning = nameof(_EventIdentifier_Warning);
         private const string _MessageCategory = nameof(_MessageCategory);
@@ -148,7 +148,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         private const string _txt_LessThan = "<";
         private const string _txt_GreaterThan = ">";
         private const string _txt_Percentage = "%";
-        /// <summary>The status of an entry whose rules are not satisfied (TaskRunner.13).</summary>
+        /// <summary>The status of an entry whose rules are not satisfied (TaskRunner.FileImportConditions).</summary>
         private const string NotSatisfied = nameof(NotSatisfied);
         #endregion
 
@@ -200,7 +200,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         #endregion
 
         #region ITaskRunner / ICheckSumUpdater
-        /// <summary>The activity log file of a run, beside its move and trace logs (TaskRunner.26).</summary>
+        /// <summary>The activity log file of a run, beside its move and trace logs (TaskRunner.ActivityTracking).</summary>
         private const string ActivityLogFile = @"\TaskActivity.jet";
         private const string ErrorActivityLogFile = @"\TaskErrorActivity.jet";
         private const string ValidationActivityFile = @"\TaskValidation.xml";
@@ -216,7 +216,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
         /// <summary>
         /// Opens the run's activity log and error activity log in activityLogPath (each with its header row), before
-        /// RunTask; CloseTaskActivityPersistance closes them. The run is initialized first (TaskRunner.20 Initialize:
+        /// RunTask; CloseTaskActivityPersistance closes them. The run is initialized first (TaskRunner.ConstructorsAndPhases Initialize:
         /// a fresh validation record and the product's text delimiter, which the logs' rows are joined with).
         /// </summary>
         public bool CreateTaskActivityPersistance(string activityLogPath)
@@ -266,7 +266,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             return RunTask(taskBase.TaskName, false);
         }
 
-        /// <summary>Starts an empty validation record (TaskRunner.20 Initialize).</summary>
+        /// <summary>Starts an empty validation record (TaskRunner.ConstructorsAndPhases Initialize).</summary>
         private void InitializeTaskValidationActivity()
         {
             _taskValidationActivity = new Dictionary<TaskActivityType, string>();
@@ -399,7 +399,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
         #region Value of a field of an item
         /// <summary>
-        /// Sets a mapped value on a field of the item being imported (TaskRunner.5, 28): managed-metadata fields through
+        /// Sets a mapped value on a field of the item being imported (TaskRunner.FieldValueAssignment, FieldsAndBusinessData): managed-metadata fields through
         /// SetMetadataValueForTaxonomy, external-data fields through SetMetadataValueForBDC, any other field as it
         /// stands. compiledValue is the value as set for the field; the result is the message of what failed (empty
         /// when nothing did).
@@ -507,7 +507,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
         /// <summary>
         /// Checks only the last path segment, with its extension removed. The online character set is smaller than the
-        /// on-premises one; allowEscapeChars (SharePoint 2013 or later, TaskRunner.13, 14) also lets '#' and '%' through.
+        /// on-premises one; allowEscapeChars (SharePoint 2013 or later, TaskRunner.FileImportConditions, FolderImportConditions) also lets '#' and '%' through.
         /// </summary>
         private bool IsValidFileName(string path, bool isOnline, bool allowEscapeChars)
         {
@@ -595,17 +595,17 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         }
         #endregion
 
-        /// <summary>The target library of the entry being imported (TaskRunner.15 opens it through the web of the entry's destination).</summary>
+        /// <summary>The target library of the entry being imported (TaskRunner.TargetConnectAndMigration opens it through the web of the entry's destination).</summary>
         internal Pelvera.SharePoint.Lists.List _list;
 
-        /// <summary>The web of the entry's destination and the connection it was found through (TaskRunner.15).</summary>
+        /// <summary>The web of the entry's destination and the connection it was found through (TaskRunner.TargetConnectAndMigration).</summary>
         private Pelvera.SharePoint.Lists.TargetWeb _web;
         private Pelvera.SharePoint.Remoting.RequestManagement.SPRequestManager _destinationRequestManager;
 
-        /// <summary>The target folder of the entry (TaskRunner.15) and the document set that later files go into (TaskRunner.22, 17).</summary>
+        /// <summary>The target folder of the entry (TaskRunner.TargetConnectAndMigration) and the document set that later files go into (TaskRunner.FolderProcess, ImportProcess).</summary>
         private Pelvera.SharePoint.Lists.RemoteFolder _folder;
         private Pelvera.SharePoint.Lists.RemoteFolder _docSetFolder;
-        /// <summary>The content type of the folder last processed (TaskRunner.22 sets it, TaskRunner.17 reads it).</summary>
+        /// <summary>The content type of the folder last processed (TaskRunner.FolderProcess sets it, TaskRunner.ImportProcess reads it).</summary>
         private Microsoft.SharePoint.Client.ContentType _folderCType;
 
         // The request parity a connection is opened with, as the list pages make it (carried over from 022
@@ -624,7 +624,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         }
 
         #region Counters of the run and its imported items (each file and folder step ends in one of these)
-        // The counters feed the progress and the summary (TaskRunner.26, TaskRunner.20); the library statistics and
+        // The counters feed the progress and the summary (TaskRunner.ActivityTracking, TaskRunner.ConstructorsAndPhases); the library statistics and
         // the entry's remaining files, folders and bytes are kept in TaskStatus.xml and the task entries. A handled
         // file or folder, whatever its result, is read off its entry's remaining count.
         private void CountFile(int entryIndex, string libraryUrl, double size, string counter)
@@ -729,7 +729,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         #endregion
 
         #region Document properties of the file being imported (DSOFile)
-        // The run opens the properties of each source file once (CreateInstanceForFilePropertyContainers, TaskRunner.17)
+        // The run opens the properties of each source file once (CreateInstanceForFilePropertyContainers, TaskRunner.ImportProcess)
         // and reads the mapped ones by name until it clears them; as the engine's other copy reads them
         // (DocumentImporter.12 ReadCustomProperty / ReadDocumentProperties): a custom property of that name, else the
         // summary property of that name.
@@ -790,7 +790,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
         /// <summary>
         /// The value of the folder's property propertyName as the file system holds it (Name, FullName, CreationTime,
-        /// LastWriteTime, Attributes …; TaskRunner.4, 13: folder names, dates and users from folder properties);
+        /// LastWriteTime, Attributes …; TaskRunner.FolderSystemMetadata, FileImportConditions: folder names, dates and users from folder properties);
         /// errorMessage says why there is none.
         /// </summary>
         private string FetchFolderProperties(string propertyName, string folderPath, out string errorMessage)
@@ -814,7 +814,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
         /// <summary>
         /// The shell property propertyName (SystemProperty) of a file or folder, for the file system and media columns of a
-        /// metadata rule row (TaskRunner.12). The shell's property store is not on this system: the file system gives the
+        /// metadata rule row (TaskRunner.MetadataRuleRows). The shell's property store is not on this system: the file system gives the
         /// attributes, path and names, the run's user and computer, the document properties (DSOFile) the summary
         /// ones; any other property (media, image) has no value, and action says so.
         /// </summary>
@@ -852,7 +852,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         }
 
         /// <summary>
-        /// The value a formula names (TaskRunner.25): a metadata column of the item's row for the metadata source, else
+        /// The value a formula names (TaskRunner.SolveFormula): a metadata column of the item's row for the metadata source, else
         /// a document property of the file (as the list updater's runner of the same family does for its row,
         /// 023 TaskRunnerCore.7 ValueFromSource). A name the row does not hold gives an empty value and a log entry.
         /// </summary>

@@ -1,7 +1,7 @@
 // Records that the runner TaskRunner hands between its steps (missing from the first commit), written from its files:
 // a source row read from the task (SourceRetrievalProcess), the item prepared for import (PrepareProcess) and what
 // the import returns (DestinationItemDetails), a folder of the source tree, and a folder's or file's resolved system value
-// (TaskRunner.4, ReviewApprovalSettings; TaskRunner.5 reads the same results as FieldValues). They stay out of the build with the
+// (TaskRunner.FolderSystemMetadata, ReviewApprovalSettings; TaskRunner.FieldValueAssignment reads the same results as FieldValues). They stay out of the build with the
 // runner, since they name its nested FolderOption. The members typed by the destination object model (parent folder,
 // list, default fields) are not here yet: the runner's files name that model in several incompatible forms.
 using System;
@@ -27,7 +27,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public bool CanAllowDocumentSet { get; set; }
         public FolderTraversalOption FolderImportOption { get; set; } = FolderTraversalOption.AllFilesAndFolders;
         public TaskRunner.FolderOption FolderUpdateOption { get; set; } = TaskRunner.FolderOption.UpdateTopFolderOnly;
-        /// <summary>The target folder the row's item goes in (TaskRunner.15 sets it once the destination is checked).</summary>
+        /// <summary>The target folder the row's item goes in (TaskRunner.TargetConnectAndMigration sets it once the destination is checked).</summary>
         public Pelvera.SharePoint.Lists.RemoteFolder ParentFolder { get; set; }
     }
 
@@ -46,7 +46,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// <summary>The metadata read for the item and the target folder it goes in.</summary>
         public System.Collections.Generic.Dictionary<string, object> Values { get; set; }
         public Pelvera.SharePoint.Lists.RemoteFolder ParentFolder { get; set; }
-        /// <summary>The target item (file or folder) the step works on (TaskRunner.17, 22, 23, Main).</summary>
+        /// <summary>The target item (file or folder) the step works on (TaskRunner.ImportProcess, FolderProcess, FileAndUpdateProcess, Main).</summary>
         public Pelvera.SharePoint.Lists.RemoteItem RemoteObject { get; set; }
         public ActivityLogData Tracker { get; set; }
     }
@@ -88,7 +88,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         public System.Collections.Generic.Dictionary<string, object> MetadaValues { get; set; }
     }
 
-    /// <summary>A term value holding characters a term may not have (TaskRunner.2 throws it when creating missing terms
+    /// <summary>A term value holding characters a term may not have (TaskRunner.TaxonomyAndContentType throws it when creating missing terms
     /// and collects the values that raise it).</summary>
     public class InvalidTermCharactersException : Exception
     {

@@ -1,7 +1,7 @@
-// The run's statistics (missing from the first commit), written from TaskRunner's calls (TaskRunner.20 creates, fills
-// and saves it as TaskStatus.xml in the run's folder; TaskRunner.15 adds each target library's source totals; the
+// The run's statistics (missing from the first commit), written from TaskRunner's calls (TaskRunner.ConstructorsAndPhases creates, fills
+// and saves it as TaskStatus.xml in the run's folder; TaskRunner.TargetConnectAndMigration adds each target library's source totals; the
 // runner's Increment* counters add what each file and folder came to), in the XElement style of TaskLibrariesManager
-// and TaskEntriesManager beside it. RunTask (TaskRunner.21) adds the run's result when it knows it.
+// and TaskEntriesManager beside it. RunTask (TaskRunner.RunAndCancelTask) adds the run's result when it knows it.
 using System;
 using System.Linq;
 using System.Xml.Linq;

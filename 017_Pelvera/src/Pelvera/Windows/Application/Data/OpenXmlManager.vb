@@ -224,7 +224,7 @@ Namespace Pelvera.Windows.Application.Data
 
 #Region " Workbook of a run "
 
-        ' The importer's runs (010 TaskRunner.16, 19) keep their content workbook open while they run.
+        ' The importer's runs (010 TaskRunner.LibraryProcess, InventoryProcess) keep their content workbook open while they run.
         Private _document As SpreadsheetDocument
 
         ''' <summary>

@@ -1,5 +1,5 @@
 // The file-system properties of a source file read into a property bag (missing from the first commit): the runner's
-// (TaskRunner.7 FetchFileOwnerValue) fallback for a path that the FileInfo route does not open, which reads the owner
+// (TaskRunner.FileOperations FetchFileOwnerValue) fallback for a path that the FileInfo route does not open, which reads the owner
 // from the bag under Names.NT_FSO_FILE_OWNER.
 using System.Collections.Generic;
 using System.Security.AccessControl;

@@ -66,13 +66,13 @@ namespace Pelvera.Dockit.Importing.Model.IO
             return withExtension ? System.IO.Path.GetFileName(path) : System.IO.Path.GetFileNameWithoutExtension(path);
         }
 
-        /// <summary>The file's extension with its dot (TaskRunner.13 fills the rule table's extension column with it).</summary>
+        /// <summary>The file's extension with its dot (TaskRunner.FileImportConditions fills the rule table's extension column with it).</summary>
         public static string Extention(string path)
         {
             return System.IO.Path.GetExtension(path);
         }
 
-        /// <summary>The dates, size and name of a file or folder (TaskRunner.13, 14 fill the rule table with them; a folder
+        /// <summary>The dates, size and name of a file or folder (TaskRunner.FileImportConditions, FolderImportConditions fill the rule table with them; a folder
         /// has no length).</summary>
         public static FileContentProperties GetFileProperties(string path)
         {
@@ -125,7 +125,7 @@ namespace Pelvera.Dockit.Importing.Model.IO
             System.IO.Directory.Delete(path);
         }
 
-        // The runner's (TaskRunner.10) form with the recursive flag.
+        // The runner's (TaskRunner.MoveProcess) form with the recursive flag.
         public static void Delete(string path, bool recursive)
         {
             System.IO.Directory.Delete(path, recursive);
@@ -161,11 +161,11 @@ namespace Pelvera.Dockit.Importing.Model.IO
     public static class Path
     {
         public const string Separator2 = "/";
-        /// <summary>The separator of the source's local paths (TaskRunner.10 ends and joins folder paths with it).</summary>
+        /// <summary>The separator of the source's local paths (TaskRunner.MoveProcess ends and joins folder paths with it).</summary>
         public const string SeparatorChar = "\\";
     }
 
-    /// <summary>Opening and moving the source's files by their full paths (TaskRunner.6 opens the file to upload, TaskRunner.10
+    /// <summary>Opening and moving the source's files by their full paths (TaskRunner.FileImportProcess opens the file to upload, TaskRunner.MoveProcess
     /// moves imported files after the run).</summary>
     public static class LongPathReader
     {

@@ -80,7 +80,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
                     _shreDocVersion = _curItem.DocumentVersion;
 
                     // DefaultFields is read by fixed position, in AssignDefaultFieldsValue's order
-                    // (TaskRunner.5): 0 the content type (a destination file only where a producer
+                    // (TaskRunner.FieldValueAssignment): 0 the content type (a destination file only where a producer
                     // puts one there), 7 the check-in comment.
                     _destFile = _curItem.DefaultFields[0].Value as File;
                     _destDocVersion = _curItem.DefaultFields[7].Value.ToString();
