@@ -1,5 +1,5 @@
 // Missing pieces of the item model (SPItemCache, main class in HandlerBase.cs; handler base in
-// SPItemCache.cs; RestHandler in SPItemCache.2.cs; SoapHandler in SPItemCache.4/.5/.6/.7.cs): the
+// SPItemCache.cs; RestHandler in SPItemCache.RestHandler.cs; SoapHandler in SPItemCache.SoapHandler.cs, SPItemCache.SoapHandler.VersionsAndMetadata.cs, SPItemCache.SoapHandler.ItemPropertiesXml.cs and SPItemCache.SoapHandler.LoadPropertiesAsync.cs): the
 // handler files come from other versions, so the names under which they reach the item, its context
 // and its loaded values are joined here to the fields of the handler base; the declarations of the
 // handlers' own fields; and the members of the list, field and value classes, the string helpers and

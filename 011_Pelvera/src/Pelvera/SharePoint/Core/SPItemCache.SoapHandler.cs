@@ -305,7 +305,7 @@ namespace Pelvera.SharePoint.Core
             #endregion
         }
 
-#if OTHER_VERSION // repeat of RestHandler members built from SPItemCache.2.cs
+#if OTHER_VERSION // repeat of RestHandler members built from SPItemCache.RestHandler.cs
         private sealed partial class RestHandler : Handler,
             ICache<XPathNavigator>
         {
