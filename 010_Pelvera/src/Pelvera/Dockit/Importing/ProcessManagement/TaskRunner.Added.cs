@@ -499,7 +499,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         }
         #endregion
 
-        #region Name and length rules of a destination (carried over from the other copy, DocumentImport/ImportTask.25:
+        #region Name and length rules of a destination (carried over from the other copy, DocumentImport/ImportTask.ValidationAndActivity:
         // IsValidFileName and IsWithinLengthLimits)
         // The reserved name marker and prefix of that copy's string table (placeholders holding their own names, BUILD.md).
         private const string ReservedNameMarker = nameof(ReservedNameMarker);
@@ -731,7 +731,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         #region Document properties of the file being imported (DSOFile)
         // The run opens the properties of each source file once (CreateInstanceForFilePropertyContainers, TaskRunner.ImportProcess)
         // and reads the mapped ones by name until it clears them; as the engine's other copy reads them
-        // (DocumentImporter.12 ReadCustomProperty / ReadDocumentProperties): a custom property of that name, else the
+        // (DocumentImporter.PropertiesAndItemMetadata ReadCustomProperty / ReadDocumentProperties): a custom property of that name, else the
         // summary property of that name.
         private readonly Dictionary<string, DSOFile.OleDocumentProperties> _filePropertyContainers =
             new Dictionary<string, DSOFile.OleDocumentProperties>(StringComparer.InvariantCultureIgnoreCase);
