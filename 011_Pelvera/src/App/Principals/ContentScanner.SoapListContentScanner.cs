@@ -9,7 +9,7 @@ using System.Xml;
 using System.Xml.XPath;
 using App.Helpers;
 using Diagnostics2;
-using fpig9Z;
+using Pelvera.SharePoint.Core.Utilities;
 using Newtonsoft.Json;
 
 namespace App.Principals

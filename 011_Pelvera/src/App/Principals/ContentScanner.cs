@@ -8,7 +8,7 @@ namespace App.Principals
     using global::System.Threading.Tasks;
     using global::System.Xml;
     using global::System.Xml.XPath;
-    using global::fpig9Z;
+    using global::Pelvera.SharePoint.Core.Utilities;
     using global::Pelvera.SharePoint.Core;
 
     public partial class ContentScanner

@@ -1,5 +1,5 @@
 using App.Helpers;
-using fpig9Z;
+using Pelvera.SharePoint.Core.Utilities;
 using Microsoft.SharePoint.Client;
 using System;
 using System.Collections.Generic;

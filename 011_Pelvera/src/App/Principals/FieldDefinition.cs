@@ -741,7 +741,7 @@ namespace App.Principals
                             // The term set id is inserted into the XPath text, so the query only
                             // matches the term set this field points to.
                             var selectTermSet = string.Format(ResourceStrings.fhi(), owner.TermSetId2);
-                            var namespaceManager = new fpig9Z.FunctionXsltContext();
+                            var namespaceManager = new Pelvera.SharePoint.Core.Utilities.FunctionXsltContext();
                             namespaceManager.AddNamespace(ResourceStrings.т(), ResourceStrings.у());
 
                             var expression = navigator.Compile(selectTermSet);

@@ -10,7 +10,7 @@ using System.Threading.Tasks;
 using System.Xml.XPath;
 using App.Helpers;
 using Diagnostics2;
-using fpig9Z;
+using Pelvera.SharePoint.Core.Utilities;
 using Pelvera.SharePoint.Core;
 
 namespace App.Principals

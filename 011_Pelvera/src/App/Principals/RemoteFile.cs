@@ -7,7 +7,7 @@ using System.Xml;
 using System.Xml.XPath;
 using App.Helpers;
 using Diagnostics2;
-using fpig9Z;
+using Pelvera.SharePoint.Core.Utilities;
 
 namespace App.Principals {
     /// <summary>

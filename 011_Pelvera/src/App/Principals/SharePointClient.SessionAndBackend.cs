@@ -9,7 +9,7 @@ using System.Web.Services.Protocols;
 using System.Xml.XPath;
 using App.Helpers;
 using Diagnostics2;
-using fpig9Z;
+using Pelvera.SharePoint.Core.Utilities;
 using Pelvera.SharePoint.Core;
 
 namespace App.Principals

@@ -113,8 +113,8 @@ namespace App.Principals
                 // Both lazies use PublicationOnly, so concurrent first reads may each start a
                 // fetch and the first finished result is kept. These fetches should stay free of
                 // side effects, because they can run more than once.
-                viewQueryLazy = new global::fpig9Z.LazyTask<string>(() => GetViewQueryAsync(), System.Threading.LazyThreadSafetyMode.PublicationOnly);
-                fieldNamesLazy = new global::fpig9Z.LazyTask<System.Collections.Generic.List<string>>(() => GetFieldsAsync(), System.Threading.LazyThreadSafetyMode.PublicationOnly);
+                viewQueryLazy = new global::Pelvera.SharePoint.Core.Utilities.LazyTask<string>(() => GetViewQueryAsync(), System.Threading.LazyThreadSafetyMode.PublicationOnly);
+                fieldNamesLazy = new global::Pelvera.SharePoint.Core.Utilities.LazyTask<System.Collections.Generic.List<string>>(() => GetFieldsAsync(), System.Threading.LazyThreadSafetyMode.PublicationOnly);
             }
 
             #endregion Protected Constructors
@@ -134,9 +134,9 @@ namespace App.Principals
             protected internal string viewType;
 
             protected internal bool isHidden;
-            protected internal global::fpig9Z.LazyTask<System.Collections.Generic.List<string>> fieldNamesLazy;
+            protected internal global::Pelvera.SharePoint.Core.Utilities.LazyTask<System.Collections.Generic.List<string>> fieldNamesLazy;
 
-            protected internal readonly global::fpig9Z.LazyTask<string> viewQueryLazy;
+            protected internal readonly global::Pelvera.SharePoint.Core.Utilities.LazyTask<string> viewQueryLazy;
             #endregion Protected Internal Fields
 
             #region Protected Methods

@@ -2,7 +2,7 @@ using System;
 using System.Runtime.CompilerServices;
 using System.Threading.Tasks;
 
-namespace fpig9Z
+namespace Pelvera.SharePoint.Core.Utilities
 {
 	/// <summary>
 	/// Wraps a lazily created task so it can be awaited directly; the task is created on first

@@ -1,7 +1,7 @@
 using System.Xml.XPath;
 using System.Xml.Xsl;
 
-namespace fpig9Z
+namespace Pelvera.SharePoint.Core.Utilities
 {
     public sealed class FunctionXsltContext : XsltContext
     {
