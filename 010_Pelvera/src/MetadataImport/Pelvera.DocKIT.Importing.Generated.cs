@@ -276,7 +276,7 @@ namespace MetadataImport
 			{
 				// PNbtMZ may rewrite p_strWorkbookName through ref, so the adapter text below must
 				// use the value as it stands after this call.
-				strBuilder = new System.Text.StringBuilder(Evaluation.FWS2Q.PNbtMZ(p_strMetadataFile, ref p_strWorkbookName));
+				strBuilder = new System.Text.StringBuilder(Evaluation.ConnectionStringBuilder.PNbtMZ(p_strMetadataFile, ref p_strWorkbookName));
 				
 				try
 				{
@@ -435,7 +435,7 @@ namespace MetadataImport
 			}
 			else
 			{
-				strBuilder = new System.Text.StringBuilder(Evaluation.FWS2Q.PNbtMZ(p_strMetadataFile, ref p_strWorkbookName));
+				strBuilder = new System.Text.StringBuilder(Evaluation.ConnectionStringBuilder.PNbtMZ(p_strMetadataFile, ref p_strWorkbookName));
 				try
 				{
 					// This adapter gets a connection string instead of an open connection, so it
@@ -809,7 +809,7 @@ namespace MetadataImport
 					// below uses.
 					string strSourceWorkbookNameA	= ConnectionString;
 					System.Text.StringBuilder strBuilder = 
-						new System.Text.StringBuilder(Evaluation.FWS2Q.PNbtMZ(MetadataFilePath, ref strSourceWorkbookNameA));
+						new System.Text.StringBuilder(Evaluation.ConnectionStringBuilder.PNbtMZ(MetadataFilePath, ref strSourceWorkbookNameA));
 					ConnectionString = strSourceWorkbookNameA;
 					
 					try

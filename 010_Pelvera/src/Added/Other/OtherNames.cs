@@ -1,7 +1,7 @@
 // Names under which the other version's folders call code that stands elsewhere, missing from the first commit.
 // Each hands on to the one that holds the work: DocumentImport.AppContext (App.Models' ImportJob) is the task
 // activity log of DocumentImport.ProcessHost; ListValueSplitter.__n70f0193ce42cd4a4ec9aaf16 (BdcFields' SiteContext,
-// the "LoginName LIKE" user filter) is 017's SqlText; Evaluation.FWS2Q (MetadataImport) is DocKIT's FileInfoFetcher;
+// the "LoginName LIKE" user filter) is 017's SqlText; Evaluation.ConnectionStringBuilder (MetadataImport) is DocKIT's FileInfoFetcher;
 // Resources.ImportOptions (DocumentImport) is the model's FileOptions; Pelvera.BrivoLix.Importing.Model.MetadataOptions
 // (MetadataImport's ImportOptions2) is the model's MetadataOptions.
 namespace DocumentImport
@@ -29,7 +29,7 @@ namespace ListValueSplitter
 
 namespace Evaluation
 {
-    public static class FWS2Q
+    public static class ConnectionStringBuilder
     {
         /// <summary>The OLE DB connection string of a metadata file; the sheet to read comes back in sheetName.</summary>
         public static string PNbtMZ(string filePath, ref string sheetName)
