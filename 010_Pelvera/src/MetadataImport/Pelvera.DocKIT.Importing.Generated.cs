@@ -19,7 +19,7 @@ namespace MetadataImport
 		private ImportOptions2 m_objSettings;
 		private ConnectionTableSchema m_objConnectionTable;
 		private ImportOptions m_objOptionsTable;
-		private OAM3I m_objExporter;
+		private JobExporter m_objExporter;
 		private a.FileLocator m_objLocator;
 		private a.ProfileSchema m_objProfile;
 		private bool m_blnHasChanges;
@@ -80,7 +80,7 @@ namespace MetadataImport
 				return m_objOptionsTable;
 			}
 		}
-		public OAM3I Exporter					
+		public JobExporter Exporter					
 		{
 			get	
 			{
@@ -696,7 +696,7 @@ namespace MetadataImport
 		{
 			// Each branch returns early when its key value is empty, which leaves dej unset and
 			// skips JBM4O.
-			m_objExporter		= new OAM3I(__n092b58ae8835945738faf618());
+			m_objExporter		= new JobExporter(__n092b58ae8835945738faf618());
 
 			string strSourceType = __n092b58ae8835945738faf618();
 			if(strSourceType == ResourceStrings.ayu())

@@ -53,7 +53,7 @@ namespace MetadataImport
         }
     }
 
-    // SourceConnector and OAM3I (the source handler of a working mode) are in Added/Other/SettingsTables.R3.cs.
+    // SourceConnector and JobExporter (the source handler of a working mode) are in Added/Other/SettingsTables.R3.cs.
 }
 
 namespace a

@@ -1,9 +1,9 @@
 // Members of the other version's settings tables and handlers that their callers use and the first commit does not
-// hold (MetadataImport's SourceTable, QueryContext, ProfileSchema, SourceConnector and OAM3I; Export.Data's
+// hold (MetadataImport's SourceTable, QueryContext, ProfileSchema, SourceConnector and JobExporter; Export.Data's
 // MetadataWriter, SummaryPropertyAccessor, StringTable and ColumnMappingSettings). A table keeps its values in the
 // attribute columns of its own table (EditableRowBase.CreateTable/ReadValue/WriteValue), an unset value reads as its
 // default. MetadataImport's ImportDocument and ExportJob are Export.Data's MetadataDataSet under other names: their
-// source handler (SourceConnector, OAM3I) is MetadataDataSet's writer (MetadataWriter), their source table
+// source handler (SourceConnector, JobExporter) is MetadataDataSet's writer (MetadataWriter), their source table
 // (SourceTable, ProfileSchema) its metadata row (DocumentMetadataRow: IsMetadataHidden, ElementName, ElementTitle).
 using System.Data;
 using System.IO;
@@ -247,9 +247,9 @@ namespace MetadataImport
     }
 
     /// <summary>ExportJob's exporter of a working mode: the same handler under ExportJob's names.</summary>
-    public class OAM3I : Export.Data.MetadataWriter
+    public class JobExporter : Export.Data.MetadataWriter
     {
-        public OAM3I(string workingMode) : base(workingMode)
+        public JobExporter(string workingMode) : base(workingMode)
         {
         }
 
