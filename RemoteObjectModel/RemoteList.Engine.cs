@@ -1,4 +1,4 @@
-// The remote list, folder and field as the list updater's engine (023 TaskRunnerCore.16) reads and sets them: the
+// The remote list, folder and field as the list updater's engine (023 TaskRunnerCore.FolderMetadataValues) reads and sets them: the
 // list's base type and template, an item by id, a folder's column value, a field's title. Missing from the first commit.
 using Microsoft.SharePoint.Client;
 

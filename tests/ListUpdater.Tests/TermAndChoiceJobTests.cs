@@ -66,7 +66,7 @@ namespace ListUpdater.Tests
                     Assert.Equal(europe.Id.ToString(), first.TermGuid);
                     Assert.Equal(asia.Id.ToString(), second.TermGuid);
                     // The value is written; whether the engine also adds it to the column's choices rests on its check of
-                    // the column's type against two members of its hidden string table (TaskRunnerCore.16
+                    // the column's type against two members of its hidden string table (TaskRunnerCore.FolderMetadataValues
                     // PerformMandantoryFieldCheck), which this build does not read as plain text – so that is not asserted.
                     Assert.Equal("Urgent", Item(context, 2)["Priority"]);
                 }

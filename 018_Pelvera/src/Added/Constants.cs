@@ -19,7 +19,7 @@ namespace Pelvera.XPlica.Exporting
         public const string ListManagementToSharePoint = nameof(ListManagementToSharePoint);
         public const string SharePointToListManagement = nameof(SharePointToListManagement);
         public const string Import = nameof(Import);
-        // The type 023's list updater engine (TaskRunnerCore.11) compares its task's type with.
+        // The type 023's list updater engine (TaskRunnerCore.ItemMetadataValues) compares its task's type with.
         public const string DOCKIT_TO_PORTAL = nameof(DOCKIT_TO_PORTAL);
     }
 

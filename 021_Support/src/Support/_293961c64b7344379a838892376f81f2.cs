@@ -113,7 +113,7 @@ namespace Pelvera.DocKIT.AllList
         UserCancelled = ByCancellation,
         IncompleteByLimit = ByEvalLimit,
         EvalLimitReached = ByEvalLimit,
-        // As the list updater engine names them (023 TaskRunnerCore.6 RunTask).
+        // As the list updater engine names them (023 TaskRunnerCore.RunTask RunTask).
         RunCompleted = Completed,
         IncompleteByEvalLimit = ByEvalLimit,
         IncompleteByCancellation = ByCancellation

@@ -1,7 +1,7 @@
-// The engine's resource strings AppResource (TaskRunnerCore.5: action names, statuses, remarks, log function names).
+// The engine's resource strings AppResource (TaskRunnerCore.ProcessFoldersAndItems: action names, statuses, remarks, log function names).
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint/CAML
 // protocol states the text (separators, internal field and type names, query tags) carry it; S_Empty, by its name, is the empty text
-// (TaskRunnerCore.5 creates a folder itself with AddFolder(S_Empty)).
+// (TaskRunnerCore.ProcessFoldersAndItems creates a folder itself with AddFolder(S_Empty)).
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
     internal static class AppResource

@@ -1,4 +1,4 @@
-// The CAML query model in the namespace the engine names it (TaskRunnerCore.8/.9: Model.Criteria, Model.Expression,
+// The CAML query model in the namespace the engine names it (TaskRunnerCore.TaxonomyAndReferenceQuery/.CamlCriteriaAndItemInfo: Model.Criteria, Model.Expression,
 // Criteria.Eq…, Operator.And/Or; Model/And.cs and Or.cs derive from this Operator), handed on to 018's CAML nodes
 // (Pelvera.XPlica.Exporting.Model), which write the query text.
 using System.Collections.Generic;

@@ -48,7 +48,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal const string ContainsData = nameof(ContainsData);
         internal const string ContainsInternal = nameof(ContainsInternal);
         internal const string CreateTempFile = nameof(CreateTempFile);
-        // The run's copy of its task is a task folder (TaskRunnerCore.6): the names 020's TaskBase gives a task's settings
+        // The run's copy of its task is a task folder (TaskRunnerCore.RunTask): the names 020's TaskBase gives a task's settings
         // file (TaskSettingsFile) and items file (TaskSettingsCSVFile), under which the results viewer reads the copy.
         internal static string CurrentTaskSettings => Pelvera.DocKIT.AllList.Updating.MigrationSettings.Constants.FileNames.Task;
         internal static string CurrentTaskSettingsCSV => "ItemsToImport.CSV";

@@ -1,5 +1,5 @@
-// Declarations: the taxonomy and CAML texts of TaskRunnerCore.8 (term paths, taxonomy field types, log texts).
-// The two MMS formats keep their arguments in the form .8 itself builds a single term (label + FORWARD_SLASH + guid,
+// Declarations: the taxonomy and CAML texts of TaskRunnerCore.TaxonomyAndReferenceQuery (term paths, taxonomy field types, log texts).
+// The two MMS formats keep their arguments in the form .TaxonomyAndReferenceQuery itself builds a single term (label + FORWARD_SLASH + guid,
 // termId + ";#" + that); the taxonomy type names are SharePoint's TypeAsString values, as XPlicaListFieldTypes names them.
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint/CAML
 // protocol states the text (separators, internal field and type names, query tags) carry it.

@@ -1,7 +1,7 @@
 // Further objects of the engine's object model that its method bodies name: the answers its request handlers collect
-// (ListItemResult, DListItem, DListDocument: TaskRunnerCore.18), the user a login name resolves to (UserProperties:
-// TaskRunnerCore.15), the web whose root folder an action starts at (WebBase: .5), the folder check of .4
-// (IRemoteFolder, which is Folder), and the field and object kinds .9/.12 and TaskRunner.Core tell apart. Missing from the first commit.
+// (ListItemResult, DListItem, DListDocument: TaskRunnerCore.RequestHandlers), the user a login name resolves to (UserProperties:
+// TaskRunnerCore.FolderUsersAndContentType), the web whose root folder an action starts at (WebBase: .ProcessFoldersAndItems), the folder check of .UpdateProcess
+// (IRemoteFolder, which is Folder), and the field and object kinds .CamlCriteriaAndItemInfo/.ItemFunctionValuesAndDates and TaskRunner.Core tell apart. Missing from the first commit.
 using System;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
@@ -33,7 +33,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public Folder GetRootFolder() { return _rootFolder; }
     }
 
-    /// <summary>A destination folder as the document import (TaskRunnerCore.4) looks it up (IRemoteFolder: the project file aliases it to Folder).</summary>
+    /// <summary>A destination folder as the document import (TaskRunnerCore.UpdateProcess) looks it up (IRemoteFolder: the project file aliases it to Folder).</summary>
     public partial class Folder
     {
         public bool IsFolderAvailable() { return IsFolder(); }
@@ -61,7 +61,7 @@ namespace Pelvera.DMS.AllList
         /// <summary>The destination list's item the request answered with.</summary>
         public Pelvera.Dockit.AllList.Updating.ListManagement.ListItem Item { get; set; }
 
-        /// <summary>The item as the engine processes it (TaskRunnerCore.18 hands it to ProcessListItem).</summary>
+        /// <summary>The item as the engine processes it (TaskRunnerCore.RequestHandlers hands it to ProcessListItem).</summary>
         public static implicit operator Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(DListItem item)
         {
             return item != null ? item.Item : null;

@@ -1,4 +1,4 @@
-// The local cache of a lookup column of the destination list (TaskRunnerCore.6 PerformLocalCaching: the fields that
+// The local cache of a lookup column of the destination list (TaskRunnerCore.RunTask PerformLocalCaching: the fields that
 // ListDetailsCache.LocalCachingFields names, under the name SharePointField): all values of the column's lookup list
 // are read once, so that a lookup value resolves without a request per item. Missing from the first commit.
 using System;

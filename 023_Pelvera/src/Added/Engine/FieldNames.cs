@@ -1,7 +1,7 @@
-// SharePoint field names, types and values the engine compares with (TaskRunnerCore.10/.11/.12): XPlicaListFieldNames
-// (internal names; each name is its text), XPlicaListFieldTypes (what Field.GetSPType() returns: .11 switches on it),
+// SharePoint field names, types and values the engine compares with (TaskRunnerCore.ItemMetadataAndAttachments/.ItemMetadataValues/.ItemFunctionValuesAndDates): XPlicaListFieldNames
+// (internal names; each name is its text), XPlicaListFieldTypes (what Field.GetSPType() returns: .ItemMetadataValues switches on it),
 // XPlicaListFieldValue (resolve results) and SharePointStaticFields (the moderation fields and the file name field that
-// .10 sets; SharePoint's internal names, as 032 SPListItem reads _ModerationComments).
+// .ItemMetadataAndAttachments sets; SharePoint's internal names, as 032 SPListItem reads _ModerationComments).
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint/CAML
 // protocol states the text (separators, internal field and type names, query tags) carry it.
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement

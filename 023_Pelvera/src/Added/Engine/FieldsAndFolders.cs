@@ -1,6 +1,6 @@
-// The engine's remaining list objects: the date settings of a column (TaskRunnerCore.11), SPField (TaskRunner.Core's
-// business-data values), SPListDetails (TaskRunner.Sharepoint.Core's system data), SharePointFolder (.14),
-// SharePointList (.6), FolderInfo (.13), ServerResult (.18). Fields and folders of the destination list over the
+// The engine's remaining list objects: the date settings of a column (TaskRunnerCore.ItemMetadataValues), SPField (TaskRunner.Core's
+// business-data values), SPListDetails (TaskRunner.Sharepoint.Core's system data), SharePointFolder (.FolderSystemDates),
+// SharePointList (.RunTask), FolderInfo (.ItemUsersAndContentType), ServerResult (.RequestHandlers). Fields and folders of the destination list over the
 // engine's Field and the client library's folder. Missing from the first commit.
 using System;
 using System.Collections.Generic;
@@ -24,7 +24,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public bool IsContentApprovalEnabled { get; set; }
     }
 
-    /// <summary>A destination folder whose created/modified dates TaskRunnerCore.14 writes.</summary>
+    /// <summary>A destination folder whose created/modified dates TaskRunnerCore.FolderSystemDates writes.</summary>
     public class SharePointFolder
     {
         private readonly Csom.Folder _folder;
@@ -61,7 +61,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
     }
 
-    /// <summary>The destination list with the lookup settings the run gives it (TaskRunnerCore.6).</summary>
+    /// <summary>The destination list with the lookup settings the run gives it (TaskRunnerCore.RunTask).</summary>
     internal partial class SharePointList : Pelvera.SharePoint.Remoting.List
     {
         public object ButtonSettings { get; private set; }
@@ -87,7 +87,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         public void SetDefaultTaxonomyFetchCount(int count) { DefaultTaxonomyFetchCount = count; }
     }
 
-    /// <summary>A destination folder that the rename action renames (TaskRunnerCore.13).</summary>
+    /// <summary>A destination folder that the rename action renames (TaskRunnerCore.ItemUsersAndContentType).</summary>
     public class FolderInfo
     {
         private readonly Csom.Folder _folder;
@@ -104,7 +104,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
     }
 
-    /// <summary>An answer of the server that a request handler collects (TaskRunnerCore.18).</summary>
+    /// <summary>An answer of the server that a request handler collects (TaskRunnerCore.RequestHandlers).</summary>
     public class ServerResult
     {
         public string ServerRelativeUrl { get; set; }
@@ -172,7 +172,7 @@ namespace Pelvera.Dockit.AllList.Updating.BdcResolveManagement
 
 namespace Pelvera.DMS.AllList
 {
-    /// <summary>A folder of a destination list with its list and web (TaskRunnerCore.18's request handlers).</summary>
+    /// <summary>A folder of a destination list with its list and web (TaskRunnerCore.RequestHandlers's request handlers).</summary>
     public interface IDListFolder : IDisposable
     {
         string Url { get; }

@@ -1,6 +1,6 @@
-// What TaskRunnerCore.17's UpdateSystemData asks of the folder it updates (the engine's Folder, handed by
+// What TaskRunnerCore.SystemDataAndTracking's UpdateSystemData asks of the folder it updates (the engine's Folder, handed by
 // TaskRunner.Sharepoint.Core): its connection's client context on its web and its server-relative URL; and the root
-// folder of a CSOM list (TaskRunnerCore.5: an item's parent list). Missing from the first commit.
+// folder of a CSOM list (TaskRunnerCore.ProcessFoldersAndItems: an item's parent list). Missing from the first commit.
 using Csom = Microsoft.SharePoint.Client;
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement

@@ -1,4 +1,4 @@
-// The engine's destination folder (TaskRunnerCore.2/.5/.7/.15/.18, TaskRunnerCore_2, TaskRunner.Core,
+// The engine's destination folder (TaskRunnerCore.MetadataRuleChecks/.ProcessFoldersAndItems/.Formulas/.FolderUsersAndContentType/.RequestHandlers, TaskRunnerCore.FolderMetadata, TaskRunner.Core,
 // TaskRunner.Sharepoint.Core): one folder of the destination list under the names its partials give it – Folder,
 // ListFolder, SPFolderItem, ClientSafeSPFolder, SPTargetFolder and IDListFolder (the project file aliases those names to
 // this class) – over the client library's folder and its list item (in this build the CSOM stand-in). Missing from the
@@ -125,7 +125,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             return new Folder(_context, _webUrl, _serverRelativeUrl + "/" + (relativePath ?? string.Empty).Trim('/'));
         }
 
-        /// <summary>A new list item in this folder (CreateNewListItem, TaskRunnerCore.5): Update adds it to the list.</summary>
+        /// <summary>A new list item in this folder (CreateNewListItem, TaskRunnerCore.ProcessFoldersAndItems): Update adds it to the list.</summary>
         public Pelvera.Dockit.AllList.Updating.ListManagement.ListItem GetFolderAt()
         {
             Csom.List list = Load().ListItemAllFields.ParentList;
@@ -133,7 +133,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             return new Pelvera.Dockit.AllList.Updating.ListManagement.ListItem(item) { IsNew = true };
         }
 
-        /// <summary>The list item (file or folder) named in this folder, or that the CAML query (TaskRunnerCore.5: a
+        /// <summary>The list item (file or folder) named in this folder, or that the CAML query (TaskRunnerCore.ProcessFoldersAndItems: a
         /// &lt;Where&gt; on the reference column) finds in it (in its subfolders too for a recursive scope); null when none.</summary>
         public object GetListItem(string name, ref Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType objectType, Pelvera.SharePoint.Remoting.SPViewScope scope)
         {
@@ -179,7 +179,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
         public void Dispose() { _folder = null; }
 
-        /// <summary>The folder as the remote object model's folder (TaskRunnerCore.16's folder setters take it).</summary>
+        /// <summary>The folder as the remote object model's folder (TaskRunnerCore.FolderMetadataValues's folder setters take it).</summary>
         public static implicit operator Pelvera.DocKIT.AllList.Updating.RemoteFolder(Folder folder)
         {
             if (folder == null)

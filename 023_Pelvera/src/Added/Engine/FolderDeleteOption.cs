@@ -1,4 +1,4 @@
-// What a delete does with a folder's contents: read by the engine (TaskRunnerCore.3/.4/.5), UpdateRunner and 022's folder
+// What a delete does with a folder's contents: read by the engine (TaskRunnerCore.Start/.UpdateProcess/.ProcessFoldersAndItems), UpdateRunner and 022's folder
 // options page (For022.FolderOptionsPage).
 namespace Pelvera.DocKIT.AllList.Updating
 {
@@ -14,7 +14,7 @@ namespace Pelvera.DocKIT.AllList.Updating
         FailImport,
         SkipFolders,
         NoAction = None,
-        // The engine's delete options (TaskRunnerCore.4): the folder's items go at once, or everything goes.
+        // The engine's delete options (TaskRunnerCore.UpdateProcess): the folder's items go at once, or everything goes.
         DeleteFolderItemsInstantly,
         DeleteAll
     }

@@ -1,8 +1,8 @@
 // What the list updater engine asks of its destination's request manager (032's HttpRequestManager, the engine's
-// RequestManager): the API and cookie settings of a new connection (TaskRunnerCore.4), the walk of a folder's entries
-// that its request handlers collect (TaskRunner.Core's ProcessSPData, TaskRunnerCore.7's SubmitClientRequest, handlers
-// in TaskRunnerCore.18), the stop a handler asks for once the run may not go on (PrepareFilter) and the cancel of the
-// run (TaskRunnerCore.6's RequestReceiver), the web of the destination list (TaskRunnerCore.6's GetListData, over
+// RequestManager): the API and cookie settings of a new connection (TaskRunnerCore.UpdateProcess), the walk of a folder's entries
+// that its request handlers collect (TaskRunner.Core's ProcessSPData, TaskRunnerCore.Formulas's SubmitClientRequest, handlers
+// in TaskRunnerCore.RequestHandlers), the stop a handler asks for once the run may not go on (PrepareFilter) and the cancel of the
+// run (TaskRunnerCore.RunTask's RequestReceiver), the web of the destination list (TaskRunnerCore.RunTask's GetListData, over
 // 032's Connect) and the per-site folder the manager logs its collects into (SetLogFolder). 032 (VB, a lower layer)
 // can't see the engine's handler contracts, so these stand here as extension methods; the folder's entries are read
 // through the client library (the CSOM stand-in).

@@ -1,4 +1,4 @@
-// The item that the engine writes system users and content types to (TaskRunnerCore.13: SetSystemUsers, AssignContentType,
+// The item that the engine writes system users and content types to (TaskRunnerCore.ItemUsersAndContentType: SetSystemUsers, AssignContentType,
 // SetContentType); the engine hands them the object model's AllListManager.ListItem, which implements it.
 namespace Pelvera.Dockit.AllList.Updating.Model
 {

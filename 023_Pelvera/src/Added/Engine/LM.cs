@@ -1,5 +1,5 @@
-// String table LM (TaskRunnerCore.9 CAML builders: relation and operator names; .10/.11/.16 callers) and
-// CamlQueryConstants (TaskRunnerCore.8 SetCAMLQueryString). SetCAMLQueryString hands CamlQueryConstants.AND/EQUALS to
+// String table LM (TaskRunnerCore.CamlCriteriaAndItemInfo CAML builders: relation and operator names; .ItemMetadataAndAttachments/.ItemMetadataValues/.FolderMetadataValues callers) and
+// CamlQueryConstants (TaskRunnerCore.TaxonomyAndReferenceQuery SetCAMLQueryString). SetCAMLQueryString hands CamlQueryConstants.AND/EQUALS to
 // CreateComplexCAMLQueryString, which compares them with LM.Property1()/LM.PropertyFn(): one name written and read, so they
 // are those members. CriteriaStartTag/EndTag wrap the criteria's CAML as the query's Where element (the built model's
 // GetListItem takes a <Where> query).

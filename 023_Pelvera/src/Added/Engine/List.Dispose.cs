@@ -1,5 +1,5 @@
 // Releasing the engine's list (Added/Engine/RemotingField.cs): ListDetailsCache.Dispose disposes the lists it loaded,
-// TaskRunnerCore.4 the old destination list when a row names another one, and .5 the list at the run's end (through
+// TaskRunnerCore.UpdateProcess the old destination list when a row names another one, and .ProcessFoldersAndItems the list at the run's end (through
 // IDisposable). Missing from the first commit. A second call does nothing more.
 using System;
 

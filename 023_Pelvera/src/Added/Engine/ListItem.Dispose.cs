@@ -1,4 +1,4 @@
-// Releasing the engine's list item (Added/Engine/ListItems.cs): TaskRunnerCore.5 disposes each item it has processed
+// Releasing the engine's list item (Added/Engine/ListItems.cs): TaskRunnerCore.ProcessFoldersAndItems disposes each item it has processed
 // through IDisposable. Missing from the first commit. A second call does nothing more.
 using System;
 

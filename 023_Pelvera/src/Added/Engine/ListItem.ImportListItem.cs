@@ -1,5 +1,5 @@
-// The engine's list item as the item that the engine's system-user and content-type setters write to (TaskRunnerCore.10
-// hands its ListManagement.ListItem to SetSystemUsers and AssignContentType, which take an ImportListItem; .13 assigns the
+// The engine's list item as the item that the engine's system-user and content-type setters write to (TaskRunnerCore.ItemMetadataAndAttachments
+// hands its ListManagement.ListItem to SetSystemUsers and AssignContentType, which take an ImportListItem; .ItemUsersAndContentType assigns the
 // values by AssignValue).
 using Pelvera.Dockit.AllList.Updating.Model;
 using Csom = Microsoft.SharePoint.Client;

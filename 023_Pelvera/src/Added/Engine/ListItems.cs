@@ -1,7 +1,7 @@
-// The engine's list item (TaskRunnerCore.2/.5/.10/.11/.12, TaskRunner.Sharepoint.Core): one item of the destination
+// The engine's list item (TaskRunnerCore.MetadataRuleChecks/.ProcessFoldersAndItems/.ItemMetadataAndAttachments/.ItemMetadataValues/.ItemFunctionValuesAndDates, TaskRunner.Sharepoint.Core): one item of the destination
 // list under the names its partials give it – ListManagement.ListItem, Item, DrabedorList, AllListManager.ListItem and
 // SPFileItemProperties (the project file aliases those names to this class) – over the client library's list item (in
-// this build the CSOM stand-in), or over the remote object model's folder that TaskRunnerCore.16 hands on. Missing from
+// this build the CSOM stand-in), or over the remote object model's folder that TaskRunnerCore.FolderMetadataValues hands on. Missing from
 // the first commit.
 using System;
 using System.Collections;
@@ -31,7 +31,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             Attach(item);
         }
 
-        /// <summary>The remote object model's folder as the engine's item (TaskRunnerCore.16 hands it to .11's setters): the
+        /// <summary>The remote object model's folder as the engine's item (TaskRunnerCore.FolderMetadataValues hands it to .ItemMetadataValues's setters): the
         /// values set on the item are the folder's metadata, and Update writes them.</summary>
         public static implicit operator ListItem(Pelvera.DocKIT.AllList.Updating.RemoteFolder folder)
         {
@@ -48,7 +48,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             return item;
         }
 
-        /// <summary>The item as the remote object model's item (TaskRunnerCore.8's taxonomy setter takes it): the folder's own
+        /// <summary>The item as the remote object model's item (TaskRunnerCore.TaxonomyAndReferenceQuery's taxonomy setter takes it): the folder's own
         /// item for a remote folder, else the list's item with this item's id.</summary>
         public static implicit operator Pelvera.DocKIT.AllList.Updating.RemoteItem(ListItem item)
         {
@@ -84,7 +84,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             }
         }
 
-        // The item's own values as TaskRunnerCore.9 (GatherDestinationListItemInformation) reads them.
+        // The item's own values as TaskRunnerCore.CamlCriteriaAndItemInfo (GatherDestinationListItemInformation) reads them.
         public bool IsDocumentList { get { return ClientItem != null && ClientItem.ParentList.BaseType == Csom.BaseType.DocumentLibrary; } }
         public DateTime CreatedDateTime { get { return Convert.ToDateTime(_properties["Created"] ?? DateTime.MinValue); } }
         public DateTime LastModifiedDateTime { get { return Convert.ToDateTime(_properties["Modified"] ?? DateTime.MinValue); } }
@@ -240,7 +240,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             return true;
         }
 
-        /// <summary>A managed metadata value as TaskRunnerCore.8 compiles it ("wssid;#label/term id") as the term's value;
+        /// <summary>A managed metadata value as TaskRunnerCore.TaxonomyAndReferenceQuery compiles it ("wssid;#label/term id") as the term's value;
         /// any other value as it is.</summary>
         private static object ToClientValue(object value)
         {
@@ -283,7 +283,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
             item.DeleteObject();
             item.Context.ExecuteQuery();
             _item = null;
-            // A new item stands for no item of the list: the delete drops it and fails (TaskRunnerCore.5 logs -800).
+            // A new item stands for no item of the list: the delete drops it and fails (TaskRunnerCore.ProcessFoldersAndItems logs -800).
             return !IsNew;
         }
 

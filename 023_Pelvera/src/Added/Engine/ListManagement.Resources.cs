@@ -1,6 +1,6 @@
-// Resources of the ListManagement namespace that TaskRunnerCore.2 names as Updating.ListManagement.Resources (metadata
+// Resources of the ListManagement namespace that TaskRunnerCore.MetadataRuleChecks names as Updating.ListManagement.Resources (metadata
 // rule row columns, field type names compared with a field's Type, log texts), and ExportTaskRunner.TaskType, the export
-// task's type that TaskRunnerCore.5 compares the task's type with. The SP_ type members are SharePoint's field type names.
+// task's type that TaskRunnerCore.ProcessFoldersAndItems compares the task's type with. The SP_ type members are SharePoint's field type names.
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint
 // protocol states the text (separators, SharePoint type names, date formats) carry it.
 namespace Pelvera.Dockit.AllList.Updating.ListManagement

@@ -1,9 +1,9 @@
-// Localization: the engine's progress, action and error texts (TaskRunnerCore.4: the update process and its action
+// Localization: the engine's progress, action and error texts (TaskRunnerCore.UpdateProcess: the update process and its action
 // names; New_Folder is the batch file column the UpdateRunner reads, BatchFileFields.New_Folder), and StringResources,
-// Strings, StringHelper: the log and section texts of TaskRunnerCore.18/.cs and the path separators of .5.
+// Strings, StringHelper: the log and section texts of TaskRunnerCore.RequestHandlers/.cs and the path separators of .ProcessFoldersAndItems.
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint
 // protocol states the text (separators, SharePoint type names, date formats) carry it. ImportDocuments, the task type of
-// the lookup-file route (TaskRunnerCore.4), is the library (batch) wizard's task type that the task is saved under.
+// the lookup-file route (TaskRunnerCore.UpdateProcess), is the library (batch) wizard's task type that the task is saved under.
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
     internal static class Localization

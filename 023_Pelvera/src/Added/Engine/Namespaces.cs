@@ -1,16 +1,16 @@
 // Namespaces that the list updater engine's files (ProcessManagement/TaskRunnerCore*.cs, TaskRunner.Core.cs,
 // TaskRunner.Sharepoint.Core.cs, ListDetailsCache.cs) import on their using lines and that no built file of 023 or its
 // references holds (as 018's Added/Namespaces.cs does for its engine). Using lines mended instead:
-// - Pelvera.SharePoint.Remoting.Field, .Field.TypeInfo and .List (TaskRunnerCore.6): Field and List are types of the
+// - Pelvera.SharePoint.Remoting.Field, .Field.TypeInfo and .List (TaskRunnerCore.RunTask): Field and List are types of the
 //   object model, so those three lines are dropped;
-// - Pelvera.Dockit.AllList.Updating.Lookup and .Lookup.LookupBatchClient (TaskRunnerCore.5): a namespace Lookup there
-//   would hide the type Lookup that .9 names by its alias, so those two lines are dropped;
-// - Pelvera.Dockit.AllList.Updating.Schema and its *TableAdapters (TaskRunnerCore.cs, .17): pointed at 023's built
+// - Pelvera.Dockit.AllList.Updating.Lookup and .Lookup.LookupBatchClient (TaskRunnerCore.ProcessFoldersAndItems): a namespace Lookup there
+//   would hide the type Lookup that .CamlCriteriaAndItemInfo names by its alias, so those two lines are dropped;
+// - Pelvera.Dockit.AllList.Updating.Schema and its *TableAdapters (TaskRunnerCore.cs, .SystemDataAndTracking): pointed at 023's built
 //   Pelvera.DocKIT.AllList.Updating.Schema, whose TableAdapters namespaces stand at the end here;
-// - Pelvera.Windows.Application.Logging.ErrorLog (ListDetailsCache, TaskRunnerCore.2/.3/.7/.12): a type of 017 that
+// - Pelvera.Windows.Application.Logging.ErrorLog (ListDetailsCache, TaskRunnerCore.MetadataRuleChecks/.Start/.Formulas/.ItemFunctionValuesAndDates): a type of 017 that
 //   those files read as ErrorLog.X, so the line is an alias of it;
-// - added aliases: RunTaskResult (.6, 021's Pelvera.DocKIT.AllList.RunTaskResult) and TaskRunnerStatusUpdateEventSource
-//   (.3, .17, 020's Pelvera.DocKIT one). The alias "using c = System;" of .12 stays: the project file references 012,
+// - added aliases: RunTaskResult (.RunTask, 021's Pelvera.DocKIT.AllList.RunTaskResult) and TaskRunnerStatusUpdateEventSource
+//   (.Start, .SystemDataAndTracking, 020's Pelvera.DocKIT one). The alias "using c = System;" of .ItemFunctionValuesAndDates stays: the project file references 012,
 //   whose global namespace c it conflicts with, under an alias.
 namespace Pelvera.Common.Task { }
 namespace Pelvera.DMS.AllList.Updating.Parsing { }

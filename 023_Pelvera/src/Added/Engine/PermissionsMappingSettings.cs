@@ -1,4 +1,5 @@
-// The permission mapping template that the engine loads for system users (TaskRunnerCore.cs/.11–.16:
+// The permission mapping template that the engine loads for system users (TaskRunnerCore.cs/.ItemMetadataValues/.ItemFunctionValuesAndDates/.ItemUsersAndContentType/.FolderSystemDates/
+// .FolderUsersAndContentType/.FolderMetadataValues:
 // PermissionsMappingSettings.CreateInstance(template, user, domain[, O365]).PermissionsMapping), handed on to 020's
 // Pelvera.DocKIT.Controls.PermissionsMappingSettings, which loads the saved template.
 using Pelvera.DocKIT.Controls;

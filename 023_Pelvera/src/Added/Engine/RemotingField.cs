@@ -1,4 +1,4 @@
-// The engine's list and list field (ListDetailsCache, TaskRunnerCore.2/.6/.8/.15, TaskRunnerCore_2 name them as
+// The engine's list and list field (ListDetailsCache, TaskRunnerCore.MetadataRuleChecks/.RunTask/.TaxonomyAndReferenceQuery/.FolderUsersAndContentType, TaskRunnerCore.FolderMetadata name them as
 // Pelvera.SharePoint.Remoting.List/Field, ListManagement.Field and plain Field): one field class under those names,
 // the list holding its fields. Missing from the first commit.
 using System;
@@ -94,7 +94,7 @@ namespace Pelvera.SharePoint.Remoting
             return AllowFillIn;
         }
 
-        /// <summary>The value in the form the column stores it (TaskRunnerCore_2's folder values); returns the error, empty when it converts.</summary>
+        /// <summary>The value in the form the column stores it (TaskRunnerCore.FolderMetadata's folder values); returns the error, empty when it converts.</summary>
         public string CompileMetadataValue(string value, ref string compiledValue, ref string columnName, bool isFolder)
         {
             columnName = InternalName;
@@ -234,7 +234,7 @@ namespace Pelvera.SharePoint.Remoting
         }
 
         /// <summary>Two fields are the same column when both were read from the same remote object model's field (the
-        /// engine turns a field into that one and back, as TaskRunnerCore.16's check of the list cache's choice columns).</summary>
+        /// engine turns a field into that one and back, as TaskRunnerCore.FolderMetadataValues's check of the list cache's choice columns).</summary>
         public override bool Equals(object obj)
         {
             Field other = obj as Field;
@@ -453,7 +453,7 @@ namespace Pelvera.SharePoint.Remoting
 
 namespace Pelvera.Dockit.AllList.Updating.ListManagement
 {
-    /// <summary>The list field under the name TaskRunnerCore.2 gives it.</summary>
+    /// <summary>The list field under the name TaskRunnerCore.MetadataRuleChecks gives it.</summary>
     internal class Field : Pelvera.SharePoint.Remoting.Field
     {
         private System.Collections.Generic.List<string> _options;
@@ -485,7 +485,7 @@ namespace Pelvera.Dockit.AllList.Updating.ListManagement
 
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
-    /// <summary>The list field under the plain name the engine's partials use (TaskRunnerCore.8/.15, TaskRunnerCore_2).</summary>
+    /// <summary>The list field under the plain name the engine's partials use (TaskRunnerCore.TaxonomyAndReferenceQuery/.FolderUsersAndContentType, TaskRunnerCore.FolderMetadata).</summary>
     internal partial class Field : Pelvera.Dockit.AllList.Updating.ListManagement.Field
     {
         /// <summary>The remote object model's field read into the engine's field (its name, title, type and rules).</summary>

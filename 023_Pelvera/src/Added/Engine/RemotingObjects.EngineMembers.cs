@@ -1,4 +1,4 @@
-// The names the list updater engine (TaskRunnerCore.9/.10/.13/.14/.16, TaskRunnerCore_2, TaskRunner.Sharepoint.Core)
+// The names the list updater engine (TaskRunnerCore.CamlCriteriaAndItemInfo/.ItemMetadataAndAttachments/.ItemUsersAndContentType/.FolderSystemDates/.FolderMetadataValues, TaskRunnerCore.FolderMetadata, TaskRunner.Sharepoint.Core)
 // reads part 032's remote items, folders, files and content types by: each joined to the 032 member that holds that
 // value. Missing from the first commit.
 using System.Collections;
@@ -43,7 +43,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             public string GetUrl() => web.Url;
             public string GetSiteUrl() => web.Url;
 
-            /// <summary>The site user's id for the login name (the user is added to the site's users when missing, TaskRunnerCore.16);
+            /// <summary>The site user's id for the login name (the user is added to the site's users when missing, TaskRunnerCore.FolderMetadataValues);
             /// the unset id (ListManagement.i.kp) when no such user can be resolved.</summary>
             public string SetNullUsersfinUserCollection(string loginName, UserIDQueryType queryType, ref string resolvedLoginName)
             {
@@ -65,7 +65,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 
         extension(UserIDQueryType)
         {
-            /// <summary>The login-name query under the spelling TaskRunnerCore.16 gives it.</summary>
+            /// <summary>The login-name query under the spelling TaskRunnerCore.FolderMetadataValues gives it.</summary>
             public static UserIDQueryType loginName => UserIDQueryType.LoginName;
         }
 

@@ -1,5 +1,5 @@
 // The members of the engine's request handler contracts (RequestHandlers.cs) typed by its object model: the view query
-// and the results the request manager hands back (TaskRunnerCore.18). Built with the engine (the project file keeps it
+// and the results the request manager hands back (TaskRunnerCore.RequestHandlers). Built with the engine (the project file keeps it
 // out with ProcessManagement\**).
 using Pelvera.DMS;
 using Pelvera.SharePoint.Remoting;

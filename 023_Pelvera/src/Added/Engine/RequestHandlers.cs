@@ -1,5 +1,5 @@
-// Contracts of the list updater engine's request handlers (TaskRunnerCore.18: CommonRequestHandler, ItemRequestHandler,
-// FolderRequestHandler, which TaskRunner.Core and TaskRunnerCore.7 hand to the destination's request manager),
+// Contracts of the list updater engine's request handlers (TaskRunnerCore.RequestHandlers: CommonRequestHandler, ItemRequestHandler,
+// FolderRequestHandler, which TaskRunner.Core and TaskRunnerCore.Formulas hand to the destination's request manager),
 // missing from the first commit and written from the members all three handlers hold. The members typed by the
 // engine's object model (ViewQuery, OnCollect, OnIgnore) stand in RequestHandlers.Model.cs.
 using System;

@@ -1,4 +1,4 @@
-// Resource strings Resource (TaskRunner.Core: BDC, audience and RPC value texts) and Resources (TaskRunnerCore.13:
+// Resource strings Resource (TaskRunner.Core: BDC, audience and RPC value texts) and Resources (TaskRunnerCore.ItemUsersAndContentType:
 // user, content type and rename remarks). ErrorLabel and the three content type errors are formats; each keeps its arguments.
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint/CAML
 // protocol states the text (separators, internal field and type names, query tags) carry it.

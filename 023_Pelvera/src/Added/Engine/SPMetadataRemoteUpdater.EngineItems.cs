@@ -1,4 +1,4 @@
-// What the list updater engine (TaskRunnerCore.5/.10/.11, TaskRunner.Sharepoint.Core) asks of part 018's metadata updater
+// What the list updater engine (TaskRunnerCore.ProcessFoldersAndItems/.ItemMetadataAndAttachments/.ItemMetadataValues, TaskRunner.Sharepoint.Core) asks of part 018's metadata updater
 // for its own list item (ListManagement.ListItem, over the client library): the item's values are written through the
 // item (with or without a new version), its system values (dates, users, approval) through the updater's
 // UpdateSystemMetadata by the item's URL, and its attachments are added and removed through the client library.

@@ -1,5 +1,5 @@
-// The engine's destination list (TaskRunnerCore.2/.4/.5/.6/.9-.18, TaskRunner.Core, TaskRunner.Sharepoint.Core,
-// TaskRunnerCore_2): the list that SharePointWeb.GetList opens, over 032's SPList (built, read through the client
+// The engine's destination list (the TaskRunnerCore partials but TaskRunnerCore.cs, .Start and .Formulas; TaskRunner.Core, TaskRunner.Sharepoint.Core,
+// TaskRunnerCore.FolderMetadata): the list that SharePointWeb.GetList opens, over 032's SPList (built, read through the client
 // library – in this build the CSOM stand-in). Its folders are the engine's Folder, its items are found and written
 // through the list's client context, its fields are the engine's Field read from the list's columns. The members are
 // those the engine calls. Missing from the first commit.
@@ -236,7 +236,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             get { return _connection ?? (_connection = new DestinationConnection(this, _list.RequestManager)); }
         }
 
-        /// <summary>The destination web as the request handlers (TaskRunnerCore.18) take it.</summary>
+        /// <summary>The destination web as the request handlers (TaskRunnerCore.RequestHandlers) take it.</summary>
         public Pelvera.DMS.AllList.DListWebInfo DListWeb
         {
             get
@@ -318,7 +318,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
     }
 
-    /// <summary>The ref form of GetUserID that TaskRunnerCore.15 calls (a class cannot hold both the out and the ref form).</summary>
+    /// <summary>The ref form of GetUserID that TaskRunnerCore.FolderUsersAndContentType calls (a class cannot hold both the out and the ref form).</summary>
     internal static class SharePointListUsers
     {
         public static string GetUserID(this SharePointList list, string name, UserIDQueryType queryType, ref string loginName)
@@ -332,7 +332,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             return id;
         }
 
-        /// <summary>A field of the list's fields by internal name (TaskRunnerCore.4's reference field), null when none.</summary>
+        /// <summary>A field of the list's fields by internal name (TaskRunnerCore.UpdateProcess's reference field), null when none.</summary>
         public static Field GetFieldByInternalName(this FieldCollection fields, string internalName)
         {
             return fields.Find(f => string.Equals(f.InternalName, internalName, StringComparison.OrdinalIgnoreCase));

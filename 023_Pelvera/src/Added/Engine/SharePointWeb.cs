@@ -1,4 +1,4 @@
-// The web that the engine's GetList (TaskRunnerCore.6) opens the destination list through: the connection's
+// The web that the engine's GetList (TaskRunnerCore.RunTask) opens the destination list through: the connection's
 // RequestManager.GetListData(url) connects to the web at the URL (032's HttpRequestManager.Connect, over the client
 // library – in this build the CSOM stand-in) and hands it on as SharePointWeb, whose GetList(url) gives the list as
 // SharePointList. Missing from the first commit.
@@ -80,7 +80,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
     }
 
-    /// <summary>The connection's way to the destination web (TaskRunnerCore.6: requestManager.GetListData).</summary>
+    /// <summary>The connection's way to the destination web (TaskRunnerCore.RunTask: requestManager.GetListData).</summary>
     internal static class SharePointWebConnection
     {
         /// <summary>Connects to the web at url; webUrl comes back as the web's URL. Null when the connection fails.</summary>

@@ -1,4 +1,4 @@
-// Action statuses, remarks, log categories, result codes and task kinds of the engine (TaskRunnerCore.10/.11):
+// Action statuses, remarks, log categories, result codes and task kinds of the engine (TaskRunnerCore.ItemMetadataAndAttachments/.ItemMetadataValues):
 // ActionStatus, Uphold, Exceptional, InformationText, ErrorMessageCollector, TaskKnowing (the task's type texts) and
 // ResultCode (the action result numbers: -704 and 20 are the codes 023's Updating.cs gives a rule that failed to evaluate
 // and a rule that excluded the item; the mandatory column and name conflict codes are shown by no file and are new numbers).
@@ -38,7 +38,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         internal const string ErrorDelimiterLiteral = nameof(ErrorDelimiterLiteral);
     }
 
-    // The task kinds whose item takes its values from the lookup file's row (TaskRunnerCore.10 AssignMetadata): the
+    // The task kinds whose item takes its values from the lookup file's row (TaskRunnerCore.ItemMetadataAndAttachments AssignMetadata): the
     // library (batch) task reads its CSV file so.
     internal static class TaskKnowing
     {

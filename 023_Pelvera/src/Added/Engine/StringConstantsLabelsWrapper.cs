@@ -1,6 +1,6 @@
-// StringConstantsLabelsWrapper: the labels and field names TaskRunnerCore.12 reads through its Instance (system
+// StringConstantsLabelsWrapper: the labels and field names TaskRunnerCore.ItemFunctionValuesAndDates reads through its Instance (system
 // fields it skips, date and user remarks). The field name members are XPlicaListFieldNames' names; the created and
-// modified dates are SharePoint's Created and Modified fields, which .12 sets in the sortable form of LocalDateTime.
+// modified dates are SharePoint's Created and Modified fields, which .ItemFunctionValuesAndDates sets in the sortable form of LocalDateTime.
 // Placeholders per BUILD.md "Hidden strings": each text holds its own name; only members whose name or the SharePoint/CAML
 // protocol states the text (separators, internal field and type names, query tags) carry it.
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement

@@ -1,6 +1,6 @@
-// Names the engine's files import and that hold nothing their bodies use: the aliases Lookup (TaskRunnerCore.9),
-// ClientErrorLog (.16) and FileUtility (.4) are never read, `using Dmxml;` (.3) and 018's XPlica…12 service namespaces (.3,
-// TaskRunner.Sharepoint.Core) give no name the bodies call, nor does the alias XPathExpression (.9).
+// Names the engine's files import and that hold nothing their bodies use: the aliases Lookup (TaskRunnerCore.CamlCriteriaAndItemInfo),
+// ClientErrorLog (.FolderMetadataValues) and FileUtility (.UpdateProcess) are never read, `using Dmxml;` (.Start) and 018's XPlica…12 service namespaces (.Start,
+// TaskRunner.Sharepoint.Core) give no name the bodies call, nor does the alias XPathExpression (.CamlCriteriaAndItemInfo).
 namespace Pelvera.DMS.AllList.Lookup { }
 namespace Pelvera.DMS.ClientErrorLog { }
 namespace Pelvera.Common.FileUtility { }

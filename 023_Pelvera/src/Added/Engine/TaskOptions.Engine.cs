@@ -20,13 +20,13 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
     internal static class MetadataSystemDateUpdateOptions
     {
         internal const SystemDateUpdateOptions UpdateUsingColumn = (SystemDateUpdateOptions)DmsDate.SpecificColumn;
-        // TaskRunnerCore.12's switch (SetSystemDates)
+        // TaskRunnerCore.ItemFunctionValuesAndDates's switch (SetSystemDates)
         internal const SystemDateUpdateOptions CurrentSystemDateTime = (SystemDateUpdateOptions)DmsDate.CurrentSystemDateTime;
         internal const SystemDateUpdateOptions SpecifiedDateValue = (SystemDateUpdateOptions)DmsDate.Specific;
         internal const SystemDateUpdateOptions ColumnOptions = (SystemDateUpdateOptions)DmsDate.SpecificColumn;
         internal const SystemDateUpdateOptions SourceCreatedDateTime = (SystemDateUpdateOptions)DmsDate.SourceCreatedDateTime;
         internal const SystemDateUpdateOptions SourceLastModifiedDateTime = (SystemDateUpdateOptions)DmsDate.SourceLastModifiedDateTime;
-        // TaskRunnerCore.14's switches (the folder's dates)
+        // TaskRunnerCore.FolderSystemDates's switches (the folder's dates)
         internal const SystemDateUpdateOptions ImportDate = CurrentSystemDateTime;
         internal const SystemDateUpdateOptions UserDate = SpecifiedDateValue;
         internal const SystemDateUpdateOptions DateFromMetadata = ColumnOptions;
@@ -37,13 +37,13 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
     internal static class MetadataSystemUserUpdateOptions
     {
         internal const SystemUserUpdateOptions UpdateSystemUserUsingColumnValue = (SystemUserUpdateOptions)DmsUser.SpecificColumn;
-        // TaskRunnerCore.13's switches (SetSystemUsers)
+        // TaskRunnerCore.ItemUsersAndContentType's switches (SetSystemUsers)
         internal const SystemUserUpdateOptions DoNotUpdate = (SystemUserUpdateOptions)DmsUser.None;
         internal const SystemUserUpdateOptions Static = (SystemUserUpdateOptions)DmsUser.Specific;
         internal const SystemUserUpdateOptions Metadata = (SystemUserUpdateOptions)DmsUser.SpecificColumn;
         internal const SystemUserUpdateOptions SourceCreated = (SystemUserUpdateOptions)DmsUser.SourceCreated;
         internal const SystemUserUpdateOptions SourceModified = (SystemUserUpdateOptions)DmsUser.SourceModified;
-        // TaskRunnerCore.15's switches (the folder's users)
+        // TaskRunnerCore.FolderUsersAndContentType's switches (the folder's users)
         internal const SystemUserUpdateOptions NotToUpdate = DoNotUpdate;
         internal const SystemUserUpdateOptions FixedValue = Static;
         internal const SystemUserUpdateOptions LookupField = Metadata;
@@ -72,10 +72,10 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         // The dialog's UseDefault: the list's own status handling, so no status is sent.
         internal const ContentApprovalStatusOptions DoNotImport = (ContentApprovalStatusOptions)DmsStatus.Default;
         internal const ContentApprovalStatusOptions WriteStatusToTheColumn = (ContentApprovalStatusOptions)DmsStatus.SpecificColumn;
-        // TaskRunnerCore.10's switch: the file's own status, or the status column of the matched row
+        // TaskRunnerCore.ItemMetadataAndAttachments's switch: the file's own status, or the status column of the matched row
         internal const ContentApprovalStatusOptions UseMetadataFromFile = (ContentApprovalStatusOptions)DmsStatus.CustomProperties;
         internal const ContentApprovalStatusOptions UseDefaultStatus = WriteStatusToTheColumn;
-        // TaskRunnerCore_2's switch: keep the folder's status, or the status column
+        // TaskRunnerCore.FolderMetadata's switch: keep the folder's status, or the status column
         internal const ContentApprovalStatusOptions UseHistory = (ContentApprovalStatusOptions)DmsStatus.DoNothing;
         internal const ContentApprovalStatusOptions UseColumn = WriteStatusToTheColumn;
         internal const ContentApprovalStatusOptions Fixed = (ContentApprovalStatusOptions)DmsStatus.Specific;
@@ -186,7 +186,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
     }
 
-    // The lookup file's columns read by the fields' titles (TaskRunnerCore.16): the mapping by the same column names.
+    // The lookup file's columns read by the fields' titles (TaskRunnerCore.FolderMetadataValues): the mapping by the same column names.
     internal static class TaskMappingOption
     {
         internal const Pelvera.DocKIT.AllList.Updating.Model.MappingOptions LookupFileSeperately =
@@ -208,7 +208,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
     }
 
 
-    // Thrown by the taxonomy value splitter (TaskRunnerCore.8) for a value it can't split into terms; its callers skip the value.
+    // Thrown by the taxonomy value splitter (TaskRunnerCore.TaxonomyAndReferenceQuery) for a value it can't split into terms; its callers skip the value.
     internal class ExceptionUnSupportedTaxonomyFieldValue : Exception
     {
         internal ExceptionUnSupportedTaxonomyFieldValue(string value) : base(value) { }
@@ -225,7 +225,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
     }
 
-    // A list's versioning and approval settings (TaskRunnerCore.17): the folder's list against the destination list.
+    // A list's versioning and approval settings (TaskRunnerCore.SystemDataAndTracking): the folder's list against the destination list.
     internal class SPListSettings
     {
         internal bool VersioningEnabled, MinorVersioningEnabled, ModerationEnabled;

@@ -11,20 +11,20 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
     public abstract partial class TaskRunnerBase
     {
-        /// <summary>The list the run updates: UpdateProcess (.4) opens it through GetList (.6).</summary>
+        /// <summary>The list the run updates: UpdateProcess (.UpdateProcess) opens it through GetList (.RunTask).</summary>
         internal SharePointList _destinationList;
-        /// <summary>The content type of the item at hand (.13, .15: the list's, or the one the metadata names).</summary>
+        /// <summary>The content type of the item at hand (.ItemUsersAndContentType, .FolderUsersAndContentType: the list's, or the one the metadata names).</summary>
         internal SPContentType _destinationContentType;
-        /// <summary>The column that finds the item to update (.4, .5; GetReferenceField, .2).</summary>
+        /// <summary>The column that finds the item to update (.UpdateProcess, .ProcessFoldersAndItems; GetReferenceField, .MetadataRuleChecks).</summary>
         internal Dockit.AllList.Updating.ListManagement.Field _referenceField;
-        /// <summary>Resolves the folder users when _haveMappeduser is set (.15).</summary>
+        /// <summary>Resolves the folder users when _haveMappeduser is set (.FolderUsersAndContentType).</summary>
         internal IUserPropertiesManager _userManager;
-        /// <summary>The taxonomy columns whose terms were not found (.8 adds them; .9 and .13 start the list, each
+        /// <summary>The taxonomy columns whose terms were not found (.TaxonomyAndReferenceQuery adds them; .CamlCriteriaAndItemInfo and .ItemUsersAndContentType start the list, each
         /// with its own element type).</summary>
         internal IList _unresolvedTaxonomyFields;
     }
 
-    /// <summary>What .15 asks of _userManager: a user's properties by login name.</summary>
+    /// <summary>What .FolderUsersAndContentType asks of _userManager: a user's properties by login name.</summary>
     internal interface IUserPropertiesManager
     {
         void GetUserPropertiesByLoginName(string loginName, ref UserProperties properties);

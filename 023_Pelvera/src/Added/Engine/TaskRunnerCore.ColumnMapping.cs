@@ -1,6 +1,6 @@
 // The metadata columns of a task that 022's column mapping page saved (ColumnMapping.vb Save:
 // Lookup.MetadataOption = ColumnMapping, a choice the engine's ReadExternalMetadataTable(AsPage) in
-// TaskRunnerCore.6 has no case for): the sheet columns its rows map, and the function-mapped destinations
+// TaskRunnerCore.RunTask has no case for): the sheet columns its rows map, and the function-mapped destinations
 // as ImportSelected adds them. Missing from the first commit.
 using System;
 using System.Data;

@@ -1,4 +1,4 @@
-// The web of the destination list that TaskRunnerCore.18's CommonRequestHandler keeps (set from the runner's
+// The web of the destination list that TaskRunnerCore.RequestHandlers's CommonRequestHandler keeps (set from the runner's
 // destination list, dropped by its finalizer, asked for its request manager). Missing from the first commit.
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {

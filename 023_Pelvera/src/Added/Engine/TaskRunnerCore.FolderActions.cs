@@ -1,7 +1,7 @@
 // The list updater engine's file routes (missing from the first commit; written): the chain's folder tasks (021 declares
 // the action types CopyAndMove, CopyAndUpdate and Synchronize folder files, 022's DocKitTaskNavigation/UpdateTaskNavigator
 // pages them) and the document import whose lookup rows name files on disk (ImportManager.UploadSingleFile's copy; the
-// engine's row route of TaskRunnerCore.4 updates items only). Each file is copied into the task's library with the
+// engine's row route of TaskRunnerCore.UpdateProcess updates items only). Each file is copied into the task's library with the
 // columns of its lookup row; its outcome goes to the run's activity log (TrackUpdateProcess) as the row route's do.
 using System;
 using System.Collections.Generic;
@@ -118,7 +118,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             Csom.Folder rootFolder;
             try
             {
-                // The run's one connection to the task's list, made as TaskRunnerCore.4 makes it for a list (032's
+                // The run's one connection to the task's list, made as TaskRunnerCore.UpdateProcess makes it for a list (032's
                 // request-parity check lets it through), unless the run holds one already.
                 if (_destinationRequestManager == null)
                 {

@@ -1,5 +1,5 @@
 // The list updater engine's frame members that its partials use and none declares: the fields of the request handlers
-// of TaskRunnerCore.18, and the progress source of 018's runner interface, which the partials name (Pelvera.DMS.ITaskRunner)
+// of TaskRunnerCore.RequestHandlers, and the progress source of 018's runner interface, which the partials name (Pelvera.DMS.ITaskRunner)
 // while their own TaskRunnerEventSource is 020's TaskRunnerStatusUpdateEventSource: it hands that source's status,
 // marquee and cancel events on. Built with the engine (the project file keeps it out with ProcessManagement\**).
 using System;

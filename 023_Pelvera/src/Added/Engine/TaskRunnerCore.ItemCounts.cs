@@ -2,8 +2,8 @@
 // commit holds (missing from it): the run's result set (ExportProcessResult, one task row and one row a destination list)
 // and the library settings (LibrarySettings), kept from the engine's counters and saved beside the activity log, where the
 // results window (022's UpdateTaskActivityViewer) reads them under FileNames.ListItemProcessCountFile/ListSettingsFile;
-// the choices the run's rows brought to a choice column (.16 adds them to the list cache), written back to the column;
-// the account the run connects with; the request parity its connections are opened with (.4).
+// the choices the run's rows brought to a choice column (.FolderMetadataValues adds them to the list cache), written back to the column;
+// the account the run connects with; the request parity its connections are opened with (.UpdateProcess).
 using System;
 using System.Collections.Generic;
 using System.Collections.Specialized;
@@ -179,7 +179,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
         }
 
         /// <summary>
-        /// Writes the choices that the run's values added to the list cache's choice columns (.16) back to the columns of
+        /// Writes the choices that the run's values added to the list cache's choice columns (.FolderMetadataValues) back to the columns of
         /// the destination list, so the values written are valid choices. Through the client library, on the destination
         /// connection; a failure is logged per column and does not stop the run.
         /// </summary>

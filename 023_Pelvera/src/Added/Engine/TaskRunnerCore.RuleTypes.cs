@@ -1,6 +1,6 @@
-// The engine's own small rule types: how a metadata or delete rule check came out (TaskRunnerCore.2/.10, TaskRunnerCore_2
-// names it TaskRunnerCore.MetadataRuleValidationResult), a "changed" rule's watched date column (TaskRunnerCore.cs/.2) and
-// where a function's value comes from (TaskRunnerCore.7; the same three sources as 010's importer names).
+// The engine's own small rule types: how a metadata or delete rule check came out (TaskRunnerCore.MetadataRuleChecks/.ItemMetadataAndAttachments, TaskRunnerCore.FolderMetadata
+// names it TaskRunnerCore.MetadataRuleValidationResult), a "changed" rule's watched date column (TaskRunnerCore.cs/.MetadataRuleChecks) and
+// where a function's value comes from (TaskRunnerCore.Formulas; the same three sources as 010's importer names).
 namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
 {
     partial class TaskRunnerCore
@@ -11,7 +11,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
             ErrorOccurred,
             Satisfied,
             NotSatisfied,
-            // TaskRunnerCore.10 reads the result that ValidateMetadataRule gives as NotSatisfied under this name.
+            // TaskRunnerCore.ItemMetadataAndAttachments reads the result that ValidateMetadataRule gives as NotSatisfied under this name.
             Unsatisfied = NotSatisfied
         }
     }

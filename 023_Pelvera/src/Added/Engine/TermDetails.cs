@@ -1,4 +1,4 @@
-// A managed metadata term as the engine writes it to a taxonomy column (TaskRunnerCore.8: label and ID of a term that a
+// A managed metadata term as the engine writes it to a taxonomy column (TaskRunnerCore.TaxonomyAndReferenceQuery: label and ID of a term that a
 // field resolves or that is created for a value).
 namespace Pelvera.Dockit.AllList.Updating.Model
 {

@@ -323,7 +323,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
 
         /// <summary>
         /// A source path or URL with its percent-escapes decoded (as the list updater's runner of the same family does,
-        /// 023 TaskRunnerCore.7): Uri's decoding, else the web decoding; empty when neither can.
+        /// 023 TaskRunnerCore.Formulas): Uri's decoding, else the web decoding; empty when neither can.
         /// </summary>
         private string UnescapeDataString(string url)
         {
@@ -351,7 +351,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
             _textDelimiter = _productSettings.JetTextDelimiter;
         }
 
-        #region Content type of an item (carried over from 023 TaskRunnerCore.16 SetContentType, over the one target model)
+        #region Content type of an item (carried over from 023 TaskRunnerCore.FolderMetadataValues SetContentType, over the one target model)
         // Messages of the content type step (placeholders holding their own names, BUILD.md).
         private const string ContentTypeNotApplicable = nameof(ContentTypeNotApplicable);
         private const string ContentTypeNotFound = nameof(ContentTypeNotFound);
@@ -854,7 +854,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         /// <summary>
         /// The value a formula names (TaskRunner.25): a metadata column of the item's row for the metadata source, else
         /// a document property of the file (as the list updater's runner of the same family does for its row,
-        /// 023 TaskRunnerCore.7 ValueFromSource). A name the row does not hold gives an empty value and a log entry.
+        /// 023 TaskRunnerCore.Formulas ValueFromSource). A name the row does not hold gives an empty value and a log entry.
         /// </summary>
         private string ValueFromSource(string fieldName, string sourceType, Dictionary<string, object> metadata, string filePath)
         {

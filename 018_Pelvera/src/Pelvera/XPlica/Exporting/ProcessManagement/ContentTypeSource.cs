@@ -5,7 +5,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         Specific,
         SharePoint,
         LookupFile,
-        // 023's engine (TaskRunnerCore.13/.15): a content type that a function names.
+        // 023's engine (TaskRunnerCore.ItemUsersAndContentType/.FolderUsersAndContentType): a content type that a function names.
         Function
     }
 }

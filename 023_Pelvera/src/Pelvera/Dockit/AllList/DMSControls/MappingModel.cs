@@ -16,14 +16,14 @@ namespace Pelvera.DMS.Controls
         Blank = None, Previous = CurrentSystemDateTime, UseFolderImportDate = SpecificColumn, UseFolderCreationDate = Specific,
         UseFolderUpdationDate = Function, UseFolderCreationDateTime = CustomProperties,
         DefaultBlank = None, MetadataFile = SpecificColumn, FileProperties = CurrentSystemDateTime,
-        // The item's or folder's own dates, which the list updater engine (TaskRunnerCore.12, .14) keeps.
+        // The item's or folder's own dates, which the list updater engine (TaskRunnerCore.ItemFunctionValuesAndDates, .FolderSystemDates) keeps.
         SourceCreatedDateTime = 6, SourceLastModifiedDateTime = 7 }
     public enum MetadataSystemUserUpdateOptions { None, CurrentContributor, Specific, SpecificColumn, Function, CustomProperties,
         UseDefault = None, UseSpecifiedUser = Specific,
         Blank = None, Previous = CurrentContributor, UseFolderCreatedBy = SpecificColumn, UseFolderCheckedOutBy = Specific,
         UseFolderModifiedBy = Function, UseCustomProperty = CustomProperties,
         DefaultBlank = None, MetadataFile = SpecificColumn, FileProperties = CurrentContributor,
-        // The item's or folder's own users, which the list updater engine (TaskRunnerCore.13, .15) keeps.
+        // The item's or folder's own users, which the list updater engine (TaskRunnerCore.ItemUsersAndContentType, .FolderUsersAndContentType) keeps.
         SourceCreated = 6, SourceModified = 7 }
     // Same values as Pelvera.DocKIT.Controls.ContentTypeOptions, which the task's own metadata settings keep.
     public enum MetadataContentTypeOptions { None = 0, Specific = 1, CustomProperties = 2, SpecificColumn = 3, Function = 4, Default = 5,
@@ -31,7 +31,7 @@ namespace Pelvera.DMS.Controls
         Blank = None, Previous = Default, UseDocumentLibraryDefault = SpecificColumn, UseFolderLibraryDefault = Specific,
         UseSpecificContentType = Function, UseCustomProperty = CustomProperties,
         DefaultBlank = None, MetadataFile = SpecificColumn, FileProperties = Default,
-        // The source item's own content type, which the list updater engine (TaskRunnerCore.13) keeps.
+        // The source item's own content type, which the list updater engine (TaskRunnerCore.ItemUsersAndContentType) keeps.
         SourceContentType = 6 }
     public enum MetadataCheckInCommentOptions { None, Default, Specific, SpecificColumn, Function, CustomProperties, IncludeMetadataCheckInComments,
         Blank = None, Previous = Default, UseTitle = SpecificColumn, UseComment = Specific, UseBoth = Function,

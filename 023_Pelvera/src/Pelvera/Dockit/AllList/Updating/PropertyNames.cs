@@ -6,7 +6,7 @@ namespace Pelvera.DocKIT.AllList.Updating
     /// </summary>
     internal static class PropertyNames
     {
-        // The run's log folder, joined to the folder a runner is handed by + (TaskRunnerCore.17): it carries its separators.
+        // The run's log folder, joined to the folder a runner is handed by + (TaskRunnerCore.SystemDataAndTracking): it carries its separators.
         internal static string ActivityLogFolder => System.IO.Path.DirectorySeparatorChar + nameof(ActivityLogFolder) + System.IO.Path.DirectorySeparatorChar;
         internal static string ActivityLogTable => nameof(ActivityLogTable);
         internal static string ErrorActivityLogTable => nameof(ErrorActivityLogTable);
@@ -18,7 +18,7 @@ namespace Pelvera.DocKIT.AllList.Updating
         internal static string SystemError => nameof(SystemError);
         internal static string ActivityLoggingFailure => nameof(ActivityLoggingFailure);
 
-        // The list updater engine's (ProcessManagement/TaskRunnerCore.17) further names: WriteLine is the activity log row
+        // The list updater engine's (ProcessManagement/TaskRunnerCore.SystemDataAndTracking) further names: WriteLine is the activity log row
         // in the form of its header row (the quoted values joined by the delimiter, argument 0); JetTextDelimiter is the
         // default delimiter, as 020 Product.JetTextDelimiter falls back to; ItemCount and OverallItemCount are formats.
         internal static string ActionBaseUrl => nameof(ActionBaseUrl);
@@ -47,7 +47,7 @@ namespace Pelvera.DocKIT.AllList.Updating
         internal static string NoObjectFound => nameof(NoObjectFound);
         internal static string OverallItemCount => nameof(OverallItemCount) + " {0} {1}";
         internal static string TaskFinished => nameof(TaskFinished);
-        // The run's copy of its task (TaskRunnerCore.6), in the log folder under the name the results viewer reads it by.
+        // The run's copy of its task (TaskRunnerCore.RunTask), in the log folder under the name the results viewer reads it by.
         internal static string TaskRunUpdationFolder => ActivityLogFolder + MigrationSettings.Constants.FileNames.TaskOptionsFileName + System.IO.Path.DirectorySeparatorChar;
         internal static string UIUpdationError => nameof(UIUpdationError);
         internal static string UserError => nameof(UserError);

@@ -91,7 +91,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                         if (!CanProceed)
                         {
                             ErrorLog.ActiveErrorLogWriter.WriteToLog(Localization.UpdateProcess, Localization.CategroyUpdate, Localization.UserCancellation, i.ToString());
-                            // The run ends for the reason Update gives (TaskRunnerCore.5), not as a run that never began.
+                            // The run ends for the reason Update gives (TaskRunnerCore.ProcessFoldersAndItems), not as a run that never began.
                             _updateResult = !CanContinueUpdate ? UpdateResult.CouldntContinue : IsTaskCancelled ? UpdateResult.InCompleteByCancellation : UpdateResult.InCompleteByEvalLimit;
                             break;
                         }

@@ -78,7 +78,7 @@ namespace Pelvera.Dockit.AllList.Updating.ProcessManagement
                     _actionBaseUrl = folderHolder.BaseUrl();
                     break;
                 case Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.List:
-                    // The destination is the list itself (TaskRunnerCore.4 GetRemoteObject): its items are
+                    // The destination is the list itself (TaskRunnerCore.UpdateProcess GetRemoteObject): its items are
                     // looked up in its root folder.
                     folderHolder = _destinationList.GetRootFolder();
                     _actionBaseUrl = folderHolder.BaseUrl();
