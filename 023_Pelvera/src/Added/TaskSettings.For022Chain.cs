@@ -18,7 +18,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
 
         /// <summary>
         /// TaskWizard/TaskWizardForm(2): the hosts' Finish saves the task with Save(), which this model writes as
-        /// Save(bool) (the other version's override of Save() is out: Model/TaskSettings.2.cs); without it only the
+        /// Save(bool) (the other version's override of Save() is out: Model/TaskSettings.OtherVersion.cs); without it only the
         /// task's name and type were written.
         /// </summary>
         public override bool Save()

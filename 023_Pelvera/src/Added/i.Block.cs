@@ -1,4 +1,4 @@
-// The first commit holds this string table's accessors (ListManagement/i.cs, i.2.cs, i.3.cs) and declares its byte block h
+// The first commit holds this string table's accessors (ListManagement/i.cs, i.AccessorsKuToAbg.cs, i.AccessorsAbhToAem.cs) and declares its byte block h
 // and encoding e, but assigns neither, so every accessor threw (among them the update items file's columns, which a
 // quick update task's Save reads). Placeholder block (as 010's Added/ar.Block.cs, 022's Added/ad.Block.vb), not the
 // product's text and no decoding: each UTF-16 position holds its own ideograph, so every (offset, count) slice the
