@@ -16,9 +16,9 @@ using Pelvera.Windows.Application.Logging;
 using System.Resources;
 
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-    public partial class j8osm : f, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {
 
 		private string BuildWhereClause(__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, ref a.qrUBcZ condition, ref a.c combined)
@@ -533,7 +533,7 @@ namespace nxZDiZ
 			}
 			// Delete actions skip every metadata step; only the file properties gathered above
 			// apply to them.
-			if (this.gx != j8osm.ItemActionOptions.Delete && this.gx != j8osm.ItemActionOptions.DeleteAll)
+			if (this.gx != TaskRunnerCore.ItemActionOptions.Delete && this.gx != TaskRunnerCore.ItemActionOptions.DeleteAll)
 			{
 				if (this.gl.__n092b58ae8835945738faf618() == a.y.ώ())
 				{

@@ -2,9 +2,9 @@ using System;
 using nAcC5;
 using __nd696e69bc17857f94b8e2375;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-    public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
     {
         private bool la()
         {

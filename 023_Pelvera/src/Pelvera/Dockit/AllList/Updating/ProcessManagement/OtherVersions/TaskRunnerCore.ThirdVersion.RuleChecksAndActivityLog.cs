@@ -8,12 +8,12 @@ using System.Net;
 using System.Text;
 using System.Xml;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {   
     /// <summary>
     /// Defines the information and methods required for processing a single item in a task.
     /// </summary>
-    public partial class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
         /// <summary>
         /// Copies the field values of the item into the row used for rule evaluation
@@ -609,7 +609,7 @@ namespace nxZDiZ
                     }
 
                     // The state is reset so that the next item starts as Incomplete.
-                    zU60U = j8osm.UpdateResult.Incomplete;
+                    zU60U = TaskRunnerCore.UpdateResult.Incomplete;
 
                     ha = u.ws();
                     lx();
@@ -719,7 +719,7 @@ namespace nxZDiZ
             hn = 0;
             ho = 0;
             HFGYp = 0;
-            zU60U = j8osm.UpdateResult.Incomplete;
+            zU60U = TaskRunnerCore.UpdateResult.Incomplete;
             xmw2z = "";
             ha = "";
             // The start time of the item is taken from local time.

@@ -6,9 +6,9 @@ using System.Text;
 using Pelvera.DocKIT.Controls;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-    public class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+    public class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
     {
         /// <summary>
         /// Builds the combined field value text for item from the mapped columns, choosing bbk or

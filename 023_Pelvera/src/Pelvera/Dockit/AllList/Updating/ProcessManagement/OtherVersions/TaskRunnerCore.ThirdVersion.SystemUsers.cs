@@ -1,4 +1,4 @@
-namespace nxZDiZ {
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions {
     using System;
     using System.Collections.Generic;
     using Pelvera.DocKIT;
@@ -10,7 +10,7 @@ namespace nxZDiZ {
     /// fl.Lookup. The resolved names and lookup results are kept in eKgRG/er (created by) and et/es
     /// (modified by).
     /// </summary>
-    public class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct {
+    public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct {
         
         /// <summary>
         /// This overload only resolves the users and their lookup results into er and es. It writes

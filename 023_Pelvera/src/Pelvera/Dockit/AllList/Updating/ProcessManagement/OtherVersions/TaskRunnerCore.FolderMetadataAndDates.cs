@@ -7,9 +7,9 @@ using Pelvera.DocKIT.Controls;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-	public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+	public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
 	{
 		/// <summary>
 		/// Applies folder metadata for one item from its matching spreadsheet row: content type,

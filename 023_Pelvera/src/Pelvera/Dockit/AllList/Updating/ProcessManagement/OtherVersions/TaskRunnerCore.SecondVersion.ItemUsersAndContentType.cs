@@ -1,8 +1,8 @@
 using System.Data;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-    public class j8osm : f, __nd696e69bc17857f94b8e2375.C0mct
+    public class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {
         /// <summary>
         /// Sets the item's author and editor fields when the import settings ask for it. Each half

@@ -10,9 +10,9 @@ using Pelvera.DocKIT.Controls;
 
 #endregion
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-    public partial class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
         private void InitializeImportConditionTable()
         {

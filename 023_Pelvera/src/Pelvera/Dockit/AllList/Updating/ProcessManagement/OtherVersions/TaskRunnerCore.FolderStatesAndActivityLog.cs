@@ -19,12 +19,12 @@ using System.IO;
 using System.Linq;
 
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
 	/// <summary>
-    /// j8osm class
+    /// TaskRunnerCore class
     /// </summary>
-    public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
     {
 		/// <summary>
         /// This method is used to update the meta data for the given folder item, either through the event override or directly.

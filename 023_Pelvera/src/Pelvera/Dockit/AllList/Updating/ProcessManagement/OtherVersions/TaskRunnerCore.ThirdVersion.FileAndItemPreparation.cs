@@ -7,9 +7,9 @@ using Pelvera.SharePoint.Remoting;
 using __n9571a7e38acef1757c493517;
 using __na20a411797ef57c2117596ae;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-    public partial class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
         /// <summary>
         /// Applies source metadata to a file in a fixed order: content type, row columns, dates,

@@ -22,9 +22,9 @@ using SPMetadataUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagemen
 using SPSystemDateUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPSystemDateUpdateType;
 using SPSystemUserUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPSystemUserUpdateType;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-	public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+	public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
 	{
 		private string tgfWZ(ListItemData item, DataRow row, out bool hasMissingRequired)
 		{

@@ -6,9 +6,9 @@ using System.Globalization;
 using System.Text;
 using Pelvera.DocKIT.Controls;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-    public partial class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
         /// <summary>
         /// Builds the update for one item from a fixed mapping value per destination column rather

@@ -1,4 +1,4 @@
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
     using __nd696e69bc17857f94b8e2375;
     using System;
@@ -20,7 +20,7 @@ namespace nxZDiZ
     using Pelvera.Windows.Application.Usage;
     using Pelvera.Windows.Application.XmlAccessibility;
 
-    public partial class j8osm : n, C0mct
+    public partial class TaskRunnerCore : n, C0mct
     {
         /// <summary>
         /// Loads only the current row qFzLeZ into XDP31, then checks whether a row filter matches
@@ -163,7 +163,7 @@ namespace nxZDiZ
         /// All string fields start empty and none are null, because the rest of this file compares
         /// them with string.Empty and "" without a null check.
         /// </summary>
-        public j8osm(string UserName, string Password, ICredentials Credentials, SPAuthenticationMode AuthenticationMode) : base(UserName, Password, Credentials, AuthenticationMode)
+        public TaskRunnerCore(string UserName, string Password, ICredentials Credentials, SPAuthenticationMode AuthenticationMode) : base(UserName, Password, Credentials, AuthenticationMode)
         {
             ga = string.Empty;
             NcQwL = string.Empty;

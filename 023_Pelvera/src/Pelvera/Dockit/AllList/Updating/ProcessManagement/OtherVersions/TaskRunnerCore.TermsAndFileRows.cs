@@ -5,9 +5,9 @@ using System.Data;
 using System.Data.SqlClient;
 using Pelvera.Windows.Application.Logging;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-	public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+	public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
 	{
 		#region Member Functions
 

@@ -1,4 +1,4 @@
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
     using System;
     using System.Collections.Generic;

@@ -6,9 +6,9 @@ using Pelvera.DocKIT.Controls;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
-    public partial class j8osm : f, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {
         /// <summary>
         /// Builds field values for one item from the mapped columns and returns the collected

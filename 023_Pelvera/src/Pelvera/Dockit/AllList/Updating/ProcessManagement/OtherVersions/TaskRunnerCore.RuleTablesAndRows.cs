@@ -1,4 +1,4 @@
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
     using System;
     using System.Collections.Generic;
@@ -10,7 +10,7 @@ namespace nxZDiZ
     using Pelvera.Windows.Application.Logging;
     using Pelvera.Windows.Application.Text;
 
-    public partial class j8osm : n, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
     {
         #region BENGN
 

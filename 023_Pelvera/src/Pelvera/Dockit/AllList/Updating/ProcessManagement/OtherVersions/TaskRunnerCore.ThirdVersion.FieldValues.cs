@@ -3,12 +3,12 @@ using System.Collections.Generic;
 using System.Data;
 using System.Text;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
     /// <summary>
     /// Applies the values of a data row to the fields of an existing item.
     /// </summary>
-    public class j8osm : d, __nd696e69bc17857f94b8e2375.C0mct
+    public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
         private string BuildFieldValues(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, System.Data.DataRow row, out bool hasErrors)
         {
@@ -649,13 +649,13 @@ namespace nxZDiZ
                         // and skips the column.
                         switch (gc)
                         {
-                            case j8osm.ItemActionOptions.CreateNew:
+                            case TaskRunnerCore.ItemActionOptions.CreateNew:
                                 return false;
 
-                            case j8osm.ItemActionOptions.UpdateOrCreate:
+                            case TaskRunnerCore.ItemActionOptions.UpdateOrCreate:
                                 return item.__ncaf97de34d89f8a7e0b0c006();
 
-                            case j8osm.ItemActionOptions.OverwriteItem:
+                            case TaskRunnerCore.ItemActionOptions.OverwriteItem:
                                 return false;
                         }
                         return true;

@@ -1,4 +1,4 @@
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
     using System;
     using System.Data;
@@ -11,9 +11,9 @@ namespace nxZDiZ
     using Pelvera.Windows.Application.Logging;
     using Pelvera.SharePoint.Remoting.RequestManagement;
 
-    #region  j8osm 
+    #region  TaskRunnerCore 
 
-    public partial class j8osm : f , __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : f , __nd696e69bc17857f94b8e2375.C0mct
     {
         /// <summary>
         /// Runs every data row against the destination, one row at a time. Each row is read, its

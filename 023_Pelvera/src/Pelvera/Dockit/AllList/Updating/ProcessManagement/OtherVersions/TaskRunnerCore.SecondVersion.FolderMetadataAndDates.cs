@@ -1,10 +1,10 @@
 using System;
 
-namespace nxZDiZ
+namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
 {
     
     
-    public partial class j8osm : f, __nd696e69bc17857f94b8e2375.C0mct
+    public partial class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {
         /// <summary>
         /// Applies folder metadata for one item: finds its source row, then sets content type,
@@ -59,7 +59,7 @@ namespace nxZDiZ
             }
             this.hr(e);
             // A folder being deleted needs no metadata, so none of the steps below run for it.
-            if ((this.gx != j8osm.ItemActionOptions.Delete))
+            if ((this.gx != TaskRunnerCore.ItemActionOptions.Delete))
             {
                 // In the other mode the content type settings are first copied from cz into gl,
                 // and nothing is applied when cz is null.
@@ -405,7 +405,7 @@ namespace nxZDiZ
             this.ValidateRequiredColumns(e);
             // This starts as ErrorOccurred, so when the rules are not evaluated a later db ==
             // false is reported as a rule error.
-            j8osm.MetadataRuleValidationResult ruleResult = j8osm.MetadataRuleValidationResult.ErrorOccurred;
+            TaskRunnerCore.MetadataRuleValidationResult ruleResult = TaskRunnerCore.MetadataRuleValidationResult.ErrorOccurred;
             System.String ruleMessage = "";
             // If neither update nor delete rules are active, the item is always imported.
             if ((((this.cu == true) 
@@ -413,7 +413,7 @@ namespace nxZDiZ
                 if ((this.umLokZ == true))
                 {
                     ruleResult = this.hs(out ruleMessage);
-                    if ((ruleResult == j8osm.MetadataRuleValidationResult.Satisfied))
+                    if ((ruleResult == TaskRunnerCore.MetadataRuleValidationResult.Satisfied))
                     {
                         // The Satisfied case looks at both rule settings together, whatever the
                         // current action.
@@ -423,13 +423,13 @@ namespace nxZDiZ
                             this.db = true;
                         }
                     }
-                    else if ((ruleResult == j8osm.MetadataRuleValidationResult.Unsatisfied))
+                    else if ((ruleResult == TaskRunnerCore.MetadataRuleValidationResult.Unsatisfied))
                     {
                         // Only this mode picks the delete or update rule by action. The other mode
                         // always uses the update rule.
                         if ((ZLQ3L == a.y.ώ()))
                         {
-                            if ((this.gx == j8osm.ItemActionOptions.Delete))
+                            if ((this.gx == TaskRunnerCore.ItemActionOptions.Delete))
                             {
                                 if ((this.gl.DeleteRuleSettings.ImportIfRuleSatisfied == false))
                                 {
@@ -452,7 +452,7 @@ namespace nxZDiZ
                             }
                         }
                     }
-                    else if ((ruleResult == j8osm.MetadataRuleValidationResult.ErrorOccurred))
+                    else if ((ruleResult == TaskRunnerCore.MetadataRuleValidationResult.ErrorOccurred))
                     {
                         this.db = false;
                     }
@@ -471,7 +471,7 @@ namespace nxZDiZ
             // 20 and increments the fq counter.
             if ((this.db == false))
             {
-                if ((ruleResult == j8osm.MetadataRuleValidationResult.ErrorOccurred))
+                if ((ruleResult == TaskRunnerCore.MetadataRuleValidationResult.ErrorOccurred))
                 {
                     this.bWxRE = -704;
                     this.ff = a.y.ald();
