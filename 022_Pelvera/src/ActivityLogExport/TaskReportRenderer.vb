@@ -378,7 +378,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
     Private Sub WriteLevelOptions(ByVal objTasksettings As TaskSettings)
         Try
             ' Level options are skipped for Move and OnlyUpdate actions.
-            If objTasksettings.VMq8UZ() <> BaseActionType.Move AndAlso objTasksettings.VMq8UZ() <> BaseActionType.OnlyUpdate Then
+            If objTasksettings.GetActionType() <> BaseActionType.Move AndAlso objTasksettings.GetActionType() <> BaseActionType.OnlyUpdate Then
                 StartSection()
 
                 WriteSectionTitle(FormulaStrings.cla())
@@ -413,7 +413,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Try
             ' The section is skipped when no update rule settings exist, or when the action type
             ' is Move.
-            If objTasksettings.UpdateRuleSettings IsNot Nothing AndAlso objTasksettings.VMq8UZ() <> BaseActionType.Move Then
+            If objTasksettings.UpdateRuleSettings IsNot Nothing AndAlso objTasksettings.GetActionType() <> BaseActionType.Move Then
                 objMetadataRuleSettings = objTasksettings.UpdateRuleSettings
                 objMetadataRules = objTasksettings.metadataRules
 
@@ -462,7 +462,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Try
             ' Delete rules are skipped for Copy and Upload actions, as well as when no delete rule
             ' settings exist.
-            If objTasksettings.DeleteRuleSettings IsNot Nothing AndAlso objTasksettings.VMq8UZ() <> BaseActionType.Copy AndAlso objTasksettings.VMq8UZ() <> BaseActionType.Upload Then
+            If objTasksettings.DeleteRuleSettings IsNot Nothing AndAlso objTasksettings.GetActionType() <> BaseActionType.Copy AndAlso objTasksettings.GetActionType() <> BaseActionType.Upload Then
                 objMetadataRuleSettings = objTasksettings.DeleteRuleSettings
                 objDeleteRules = objTasksettings.deleteRules
 
@@ -509,14 +509,14 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Try
             ' Only Upload actions with StandardActionOption set get an item-action text. In every
             ' other case the row below is written with an empty value.
-            If objTasksettings.VMq8UZ() <> BaseActionType.Move AndAlso objTasksettings.VMq8UZ() <> BaseActionType.OnlyUpdate Then
+            If objTasksettings.GetActionType() <> BaseActionType.Move AndAlso objTasksettings.GetActionType() <> BaseActionType.OnlyUpdate Then
                 StartSection()
 
                 WriteSectionTitle(FormulaStrings.cke())
 
                 StartPropertyTable()
 
-                If objTasksettings.VMq8UZ() = BaseActionType.Upload Then
+                If objTasksettings.GetActionType() = BaseActionType.Upload Then
                     If objTasksettings.Metadata.StandardActionOption Then
                         Select Case objTasksettings.Metadata.ItemAction
                             Case ItemActionOptions.DeleteBeforeUpload
@@ -548,7 +548,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
         Dim bHead As Boolean = False
 
         Try
-            If objTasksettings.VMq8UZ() <> BaseActionType.Move AndAlso objTasksettings.VMq8UZ() <> BaseActionType.OnlyUpdate Then
+            If objTasksettings.GetActionType() <> BaseActionType.Move AndAlso objTasksettings.GetActionType() <> BaseActionType.OnlyUpdate Then
 
                 Dim sAttributeManagement As String
 
@@ -561,7 +561,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
 
                     bHead = True
 
-                    If objTasksettings.VMq8UZ() = BaseActionType.Upload Then
+                    If objTasksettings.GetActionType() = BaseActionType.Upload Then
                         If objTasksettings.Metadata.StandardActionOption Then
                             Select Case objTasksettings.Metadata.ItemAction
                                 Case ItemActionOptions.DeleteBeforeUpload
@@ -581,7 +581,7 @@ Inherits __nd696e69bc17857f94b8e2375.gy6WWZ
 
                             WriteProperty(FormulaStrings.ckg(), sAttributeManagement)
                         End If
-                    ElseIf objTasksettings.VMq8UZ() = BaseActionType.Update Then
+                    ElseIf objTasksettings.GetActionType() = BaseActionType.Update Then
                         ' MixedActionOption is read but not shown. Update tasks always get the
                         ' same fixed action text.
                         Dim sAttributeManagement2 As Boolean = objTasksettings.Metadata.MixedActionOption

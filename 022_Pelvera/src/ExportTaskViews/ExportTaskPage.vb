@@ -1676,7 +1676,7 @@ Partial Public Class ExportTaskPage
                 ' to TaskReportPage.
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
-                settings.mWtCNZ(True)
+                settings.SetPaginate(True)
                 settings.__n83d33623089bb70891c175df().FilterString = MessageText.ckv()
                 settings.__n83d33623089bb70891c175df().Fields = MessageText.ckw()
                 dialog.dtw = settings.__n83d33623089bb70891c175df()
@@ -1692,7 +1692,7 @@ Partial Public Class ExportTaskPage
                 Dim dialog As New c.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
-                settings.mWtCNZ(True)
+                settings.SetPaginate(True)
                 settings.__n83d33623089bb70891c175df().FilterString = MessageText.cla()
                 settings.__n83d33623089bb70891c175df().Fields = MessageText.ckw()
                 dialog.dtw = settings.__n83d33623089bb70891c175df()
@@ -1706,7 +1706,7 @@ Partial Public Class ExportTaskPage
                 Dim dialog As New c.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
-                settings.mWtCNZ(True)
+                settings.SetPaginate(True)
                 ' The dialog opens only when the metadata file exists; otherwise a warning names
                 ' the missing path.
                 If IO.File.Exists(settings.Lookup.MetadataFile) Then
@@ -1724,7 +1724,7 @@ Partial Public Class ExportTaskPage
                 e.Cancel = True
                 Dim dialog As New c.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
-                settings.mWtCNZ(True)
+                settings.SetPaginate(True)
                 ' Same as above for the batch file, with its own warning caption.
                 If IO.File.Exists(settings.BatchOptions.BatchFileName) Then
                     settings.Lookup.FileName = settings.BatchOptions.BatchFileName

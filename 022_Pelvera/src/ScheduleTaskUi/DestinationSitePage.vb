@@ -34,10 +34,10 @@ Public Class DestinationSitePage
         Me.InitializeComponent()
         ' Export keeps only the metadata tab and Import only the delete rules tab; other action
         ' types keep both.
-        If Me.settings.VMq8UZ() = Pelvera.DocKIT.AllList.BaseActionType.Export Then
+        If Me.settings.GetActionType() = Pelvera.DocKIT.AllList.BaseActionType.Export Then
             Me.__n7fc9f99984959c3a45b80cfe(MessageText.bwx)
             Me.ContentTabs.TabPages.Remove(Me.DeleteRulesTab)
-        ElseIf Me.settings.VMq8UZ() = Pelvera.DocKIT.AllList.BaseActionType.Import Then
+        ElseIf Me.settings.GetActionType() = Pelvera.DocKIT.AllList.BaseActionType.Import Then
             Me.__n7fc9f99984959c3a45b80cfe(MessageText.bwy)
             Me.ContentTabs.TabPages.Remove(Me.MetadataTab)
         End If
@@ -232,7 +232,7 @@ Public Class DestinationSitePage
     End Sub
 
     Public Overrides Function Validate() As Boolean
-        If Me.settings.VMq8UZ() = Pelvera.DocKIT.AllList.BaseActionType.Export Then
+        If Me.settings.GetActionType() = Pelvera.DocKIT.AllList.BaseActionType.Export Then
             ' Export needs at least one metadata rule and at least one file or folder metadata
             ' column.
             If Me.MetadataGrid.RowCount <= 0 Then
@@ -249,7 +249,7 @@ Public Class DestinationSitePage
                     Return False
                 End If
             End If
-        ElseIf Me.settings.VMq8UZ() = Pelvera.DocKIT.AllList.BaseActionType.Import Then
+        ElseIf Me.settings.GetActionType() = Pelvera.DocKIT.AllList.BaseActionType.Import Then
             ' Import needs at least one delete rule.
             If Me.DeleteRulesGrid.RowCount <= 0 Then
                 System.Windows.Forms.MessageBox.Show(MessageText.bwr, MessageText.κ, MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -99,11 +99,11 @@ Partial Public Class TaskWizardForm
                 Select Case Me._actionTypeValue
                     Case ResourceStrings.bzr()
 
-                        mobjTaskSettings.VmWtYZ(BaseActionType.Log)
+                        mobjTaskSettings.SetActionType(BaseActionType.Log)
 
                     Case ResourceStrings.bzs()
 
-                        mobjTaskSettings.VmWtYZ(BaseActionType.Update)
+                        mobjTaskSettings.SetActionType(BaseActionType.Update)
 
                 End Select
             Case ResourceStrings.bom()
@@ -114,15 +114,15 @@ Partial Public Class TaskWizardForm
                 Select Case Me._actionTypeValue
                     Case ResourceStrings.bzt()
 
-                        mobjTaskSettings.VmWtYZ(BaseActionType.Copy)
+                        mobjTaskSettings.SetActionType(BaseActionType.Copy)
 
                     Case ResourceStrings.bzu()
 
-                        mobjTaskSettings.VmWtYZ(BaseActionType.Move)
+                        mobjTaskSettings.SetActionType(BaseActionType.Move)
 
                     Case ResourceStrings.bzv()
 
-                        mobjTaskSettings.VmWtYZ(BaseActionType.Delete)
+                        mobjTaskSettings.SetActionType(BaseActionType.Delete)
 
                 End Select
         End Select

@@ -27,7 +27,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
         }
 
         /// <summary>TaskWizard/TaskWizardForm: sets the action type.</summary>
-        public void VmWtYZ(BaseActionType actionType)
+        public void SetActionType(BaseActionType actionType)
         {
             TaskAction = actionType;
         }

@@ -1,12 +1,10 @@
 // The names under which 022's export-task destination page (ScheduleTaskUi/DestinationSitePage) reads the task
-// (declared in no file): its action type, its name (empty while the task is new) and its update items file, whose
+// (declared in no file): its name (empty while the task is new) and its update items file, whose
 // content table holds the page's metadata and delete rule rows.
 namespace Pelvera.DocKIT.AllList
 {
     public abstract partial class TaskBase
     {
-        public BaseActionType VMq8UZ() => GetActionType();
-
         public string PF7lmZ() => TaskName;
     }
 }

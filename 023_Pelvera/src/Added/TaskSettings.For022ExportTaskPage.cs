@@ -7,6 +7,6 @@ namespace Pelvera.DocKIT.AllList.Updating.Model
     {
         public static TaskSettings __n7c6805c69d6f2747d1d935f8(string taskName, string taskType, string taskSettingsPath) => CreateInstance(taskName, taskType, taskSettingsPath);
 
-        public void mWtCNZ(bool paginate) => Paginate = paginate;
+        public void SetPaginate(bool paginate) => Paginate = paginate;
     }
 }

@@ -185,19 +185,19 @@ Partial Public Class LookupPage
                 ' the saved column choices below must be applied after this call.
                 LoadLookupData()
             End If
-            If DirectCast(taskSettings, TaskBase).VMq8UZ() = BaseActionType.Update Then
+            If DirectCast(taskSettings, TaskBase).GetActionType() = BaseActionType.Update Then
                 ContentPanel.Visible = True
                 DateTimePanel.Visible = True
                 AttachmentPanel.Visible = True
                 ReferencePanel.Visible = True
                 ActionColumnPanel.Visible = False
-            ElseIf DirectCast(taskSettings, TaskBase).VMq8UZ() = BaseActionType.Delete Then
+            ElseIf DirectCast(taskSettings, TaskBase).GetActionType() = BaseActionType.Delete Then
                 ContentPanel.Visible = False
                 DateTimePanel.Visible = False
                 AttachmentPanel.Visible = False
                 ReferencePanel.Visible = False
                 ActionColumnPanel.Visible = True
-            ElseIf DirectCast(taskSettings, TaskBase).VMq8UZ() = BaseActionType.Mixed Then
+            ElseIf DirectCast(taskSettings, TaskBase).GetActionType() = BaseActionType.Mixed Then
                 ContentPanel.Visible = True
                 DateTimePanel.Visible = True
                 AttachmentPanel.Visible = True
@@ -340,10 +340,10 @@ Partial Public Class LookupPage
         ElseIf PreviewButton.Enabled = False Then
             __n74a2824bde629e3a1bc280b5(FilePathBox, MessageText.bmc(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
-        ElseIf Not (DirectCast(taskSettings, TaskBase).VMq8UZ() = BaseActionType.Update) And ReferenceColumnBox.SelectedIndex = 0 Then
+        ElseIf Not (DirectCast(taskSettings, TaskBase).GetActionType() = BaseActionType.Update) And ReferenceColumnBox.SelectedIndex = 0 Then
             __n74a2824bde629e3a1bc280b5(ReferenceColumnBox, MessageText.bmd(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
-        ElseIf DirectCast(taskSettings, TaskBase).VMq8UZ() = BaseActionType.Mixed And ActionColumnBox.SelectedIndex = 0 Then
+        ElseIf DirectCast(taskSettings, TaskBase).GetActionType() = BaseActionType.Mixed And ActionColumnBox.SelectedIndex = 0 Then
             __n74a2824bde629e3a1bc280b5(ActionColumnBox, MessageText.bme(), "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End If
