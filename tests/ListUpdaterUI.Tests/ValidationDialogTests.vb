@@ -4,7 +4,7 @@ Imports Pelvera.DocKIT.Controls
 ''' <summary>
 ''' The list updater's formula validator (CredentialDialogs/ValidationDialog): the task's lookup file locations are its
 ''' items, its formula-mapped columns its columns, and Validate evaluates the column's formula against the item's row
-''' (nxZDiZ.DestinationClient, the importer's runner).
+''' (ListUpdaterEngine.DestinationClient, the importer's runner).
 ''' </summary>
 Public Class ValidationDialogTests
     Implements IDisposable
@@ -62,7 +62,7 @@ Public Class ValidationDialogTests
             Assert.Equal(plan, result.Cells(0).Value)
             ' The value is the evaluator's for the item's row (the runner's formula functions and quoting are hidden
             ' string tables here, so its text is not spelt out); the literal part of the formula stays.
-            Dim expected As String = New nxZDiZ.DestinationClient("", "", New System.Net.NetworkCredential(), task.DestinationSite.Authentication).EvaluateFormula(formula, lookup.Rows(1), "")
+            Dim expected As String = New ListUpdaterEngine.DestinationClient("", "", New System.Net.NetworkCredential(), task.DestinationSite.Authentication).EvaluateFormula(formula, lookup.Rows(1), "")
             Assert.Equal(expected, result.Cells(1).Value)
             Assert.EndsWith("report", expected)
             Assert.Equal(Text("SuccessRemark"), result.Cells(2).Value)

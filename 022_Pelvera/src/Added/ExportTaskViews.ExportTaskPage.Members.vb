@@ -16,8 +16,8 @@
 '   PrepareRowCountByItself, sACVt = UpdateItemsMode, xphEZZ = IsUpdateMode, as the built viewer sets them);
 ' - ExportTaskViews.ay: the row writers' contract (the built viewer's private IActivityHandler, other member names), and
 '   the grid writer's Open (= the built GridViewLoadHandler.OnPrepare: lock painting, clear rows, size columns);
-' - nxZDiZ.j8osm: the runner whose data sets the loaders read (023's nxZDiZ/j8osm*.cs, out of the build, is
-'   TaskRunnerCore renamed: this class joins the names the page calls to the engine TaskRunnerCore);
+' - ListUpdaterEngine.TaskRunnerCore: the runner whose data sets the loaders read (023's ListUpdaterEngine/TaskRunnerCore*.cs, out of the build, is
+'   an obfuscated version of TaskRunnerCore: this class joins the names the page calls to the engine TaskRunnerCore);
 ' - the progress window's members under the names the page calls (027's usynL.BackgroundTask has the same names);
 ' - AppHost.WindowRedrawLock.__n7a91232eaadbc23fdccf0215 = 027's Contracts.GridHelper (the column widths);
 ' - the string table MessageText's members: placeholders (their own names); bxo and bxq, which the page calls with
@@ -264,10 +264,10 @@ Namespace c
 
 End Namespace
 
-Namespace nxZDiZ
+Namespace ListUpdaterEngine
 
     ''' <summary>The runner whose result and library-settings data sets the viewer's loaders fill from the run's files.</summary>
-    Public Class j8osm
+    Public Class TaskRunnerCore
         Inherits Pelvera.Dockit.AllList.Updating.ProcessManagement.TaskRunnerCore
 
         Public Sub New(ByVal taskName As String, ByVal taskType As String, ByVal credentials As Net.ICredentials)

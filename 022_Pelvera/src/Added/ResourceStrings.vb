@@ -4506,7 +4506,7 @@ Friend Class ResourceStrings
     End Function
     ' The status the validator's evaluator gives a step that succeeded (CredentialDialogs/ValidationDialog reads it).
     Public Shared Function [SuccessStatus]() As String
-        Return nxZDiZ.DestinationClient.SuccessStatus
+        Return ListUpdaterEngine.DestinationClient.SuccessStatus
     End Function
     Public Shared Function [Summary]() As String
         Return NameOf([Summary])

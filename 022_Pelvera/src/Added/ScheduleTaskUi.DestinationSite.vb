@@ -6,7 +6,7 @@
 '   HttpRequestManager), whose connect hands out the connected web as __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
 '   (027's ConnectionTypes.SiteItemInfo: its URL, Dispose) with the object found at a URL and the server's version;
 '   a site that can't be opened is __n9571a7e38acef1757c493517.__nfd0fc1dbe09b77a9de7690e4;
-' - nxZDiZ.__nc9da59e6f92725ceed51187c: whether a site opens through a connection;
+' - ListUpdaterEngine.__nc9da59e6f92725ceed51187c: whether a site opens through a connection;
 ' - ExportTaskViews.TaskWizardState: the export-task wizard's navigator holding the task, site and lists its pages
 '   share (the wizard whose views it orders stands in no file: MustInherit);
 ' - ExportTaskViews.RuleEditorDialog = UpdateConditionsDialog, ExportTaskViews.MetadataDetailsDialog =
@@ -167,7 +167,7 @@ Namespace __n9571a7e38acef1757c493517
 
 End Namespace
 
-Namespace nxZDiZ
+Namespace ListUpdaterEngine
 
     Public NotInheritable Class __nc9da59e6f92725ceed51187c
         Private Sub New()

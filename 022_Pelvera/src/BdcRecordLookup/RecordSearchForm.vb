@@ -14,7 +14,7 @@ Public Class RecordSearchForm
     Private Delegate Function AddColumnDelegate(ByVal columnName As String, ByVal caption As String) As Integer
 
     Private WithEvents processStatusUpdater As Pelvera.Windows.Application.UI.ProcessStatusUpdater = Nothing
-    Private recordService As nxZDiZ.LookupService = Nothing
+    Private recordService As ListUpdaterEngine.LookupService = Nothing
 
     Private selectedFieldTitle As String = String.Empty
 
@@ -31,7 +31,7 @@ Public Class RecordSearchForm
         MatchedRecordLabel.Visible = False
         yszPVZ = fieldMap
         fs = connector
-        recordService = New nxZDiZ.LookupService(serializedDocumentId, connector)
+        recordService = New ListUpdaterEngine.LookupService(serializedDocumentId, connector)
     End Sub
 
     ''' <summary>

@@ -7,7 +7,7 @@ Imports Pelvera.DocKIT.AllList.Updating.Model
 Imports Pelvera.DocKIT.Controls
 Imports Pelvera.Windows.Application
 Imports AllListUpdatingWizard
-Imports nxZDiZ
+Imports ListUpdaterEngine
 
 Namespace CredentialDialogs
 ''' <summary>

@@ -408,13 +408,13 @@ Partial Public Class ExportTaskPage
     ''' </summary>
     Private Sub LoadStatistics(ByVal writer As ay)
         Dim hasResult As Boolean = False
-        Dim taskData As nxZDiZ.j8osm = Nothing
+        Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
             writer.__n18006a0de48f6706eee95a87()
 
             Try
-                taskData = New nxZDiZ.j8osm(String.Empty, String.Empty, Nothing)
+                taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
                     taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
@@ -674,13 +674,13 @@ Partial Public Class ExportTaskPage
     ''' </summary>
     Private Sub LoadExportDetails(ByVal writer As ay)
         Dim hasResult As Boolean = False
-        Dim taskData As nxZDiZ.j8osm = Nothing
+        Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
             writer.__n18006a0de48f6706eee95a87()
 
             Try
-                taskData = New nxZDiZ.j8osm(String.Empty, String.Empty, Nothing)
+                taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
                     taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
@@ -1318,13 +1318,13 @@ Partial Public Class ExportTaskPage
     ''' </summary>
     Private Sub LoadLibrarySettings(ByVal writer As ay)
         Dim hasResult As Boolean = False
-        Dim taskData As nxZDiZ.j8osm = Nothing
+        Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
             writer.__n18006a0de48f6706eee95a87()
 
             Try
-                taskData = New nxZDiZ.j8osm(String.Empty, String.Empty, Nothing)
+                taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
                     taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)

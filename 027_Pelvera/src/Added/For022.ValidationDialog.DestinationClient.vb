@@ -1,9 +1,9 @@
 ' 022's formula validator (CredentialDialogs/ValidationDialog, the fuller twin of 022's Dialogs/validatorDialog) creates
-' its evaluator as nxZDiZ.DestinationClient; no file of the first commit holds it. It is the mapping validator's
+' its evaluator as ListUpdaterEngine.DestinationClient; no file of the first commit holds it. It is the mapping validator's
 ' evaluator (ValidationResultStore, 010's TaskRunner, as SharePointConnection/MappingValidationDialog uses it) over a new
 ' task. It stands here, not in 022: 022 cannot reference 010 (010's global namespace Resources would hide 022's), so the
 ' runner is held, not inherited, and only this class's own members are seen from 022.
-Namespace nxZDiZ
+Namespace ListUpdaterEngine
 
     Public Class DestinationClient
         Private ReadOnly _runner As SharePointConnection.ValidationResultStore

@@ -7,7 +7,7 @@ using Pelvera.SharePoint.Remoting;
 using __n9571a7e38acef1757c493517;
 using __na20a411797ef57c2117596ae;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {

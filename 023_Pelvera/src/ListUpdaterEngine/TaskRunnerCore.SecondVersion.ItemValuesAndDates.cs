@@ -6,7 +6,7 @@ using Pelvera.DocKIT.Controls;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     public partial class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {

@@ -1,4 +1,4 @@
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions {
+namespace ListUpdaterEngine {
     using System;
     using System.Collections.Generic;
     using System.Collections.Specialized;
@@ -75,7 +75,7 @@ namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions {
             this.hj++;
             // The update block is skipped for delete actions and when the item's value from this
             // method equals fq's. Deletion is handled further down instead.
-            if (((this.gc != Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions.TaskRunnerCore.ItemActionOptions.Delete) 
+            if (((this.gc != ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
                         && (this.fq.__na125081a0ea7a5c88b26f709() != item.__na125081a0ea7a5c88b26f709())))
             {
                 this.ls(item);
@@ -228,7 +228,7 @@ namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions {
             {
                 if ((this.ga != u.to()))
                 {
-                    if ((this.gc == Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions.TaskRunnerCore.ItemActionOptions.Delete))
+                    if ((this.gc == ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete))
                     {
                         if ((this.hu(item, progressStep) == false))
                         {
@@ -300,7 +300,7 @@ namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions {
             // handled its contents. VfFML is never deleted here and jc must accept the item. The
             // same hu test and -800 marking are used as above.
             if (((this.fl.FolderOptions.ProcessWithFolderStructure == true) 
-                        && ((this.gc == Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions.TaskRunnerCore.ItemActionOptions.Delete) 
+                        && ((this.gc == ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.Delete) 
                         && ((item.Equals(this.VfFML) == false) 
                         && this.jc(item, item.__na125081a0ea7a5c88b26f709(), isLibrary)))))
             {
@@ -346,9 +346,9 @@ namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions {
                     {
                         switch (this.gc)
                         {
-                            case Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions.TaskRunnerCore.ItemActionOptions.CreateNew:
+                            case ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.CreateNew:
                                 return false;
-                            case Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions.TaskRunnerCore.ItemActionOptions.UpdateOrCreate:
+                            case ListUpdaterEngine.TaskRunnerCore.ItemActionOptions.UpdateOrCreate:
                                 return item.__ncaf97de34d89f8a7e0b0c006();
                             default:
                                 return true;

@@ -6,7 +6,7 @@ using System.Globalization;
 using System.Text;
 using Pelvera.DocKIT.Controls;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {

@@ -8,7 +8,7 @@ using Pelvera.DocKIT.AllList.Updating.ProcessManagement;
 using Pelvera.DocKIT.Controls;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     using FolderItem = __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
     using FieldDefinition = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;

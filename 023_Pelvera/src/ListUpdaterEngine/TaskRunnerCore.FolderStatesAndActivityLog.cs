@@ -19,7 +19,7 @@ using System.IO;
 using System.Linq;
 
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
 	/// <summary>
     /// TaskRunnerCore class

@@ -1,6 +1,6 @@
 using System.Data;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     public class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {

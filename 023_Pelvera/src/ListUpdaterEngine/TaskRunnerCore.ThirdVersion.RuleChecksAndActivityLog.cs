@@ -8,7 +8,7 @@ using System.Net;
 using System.Text;
 using System.Xml;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {   
     /// <summary>
     /// Defines the information and methods required for processing a single item in a task.

@@ -20,7 +20,7 @@ using __nc3aabf9d072d911f7f281961;
 using __nd696e69bc17857f94b8e2375;
 using __ne20ac245617c64d67760949a;
 using __nfa26e30032c8877e071430fd;
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     public class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {

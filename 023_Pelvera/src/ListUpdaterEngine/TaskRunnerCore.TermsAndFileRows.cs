@@ -5,7 +5,7 @@ using System.Data;
 using System.Data.SqlClient;
 using Pelvera.Windows.Application.Logging;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
 	public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
 	{

@@ -2,7 +2,7 @@ using System;
 using nAcC5;
 using __nd696e69bc17857f94b8e2375;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
     {

@@ -16,7 +16,7 @@ using Pelvera.Windows.Application.Logging;
 using System.Resources;
 
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     public partial class TaskRunnerCore : f, __nd696e69bc17857f94b8e2375.C0mct
     {

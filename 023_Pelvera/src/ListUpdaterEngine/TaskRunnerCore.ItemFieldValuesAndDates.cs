@@ -6,7 +6,7 @@ using System.Text;
 using Pelvera.DocKIT.Controls;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     public class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
     {

@@ -1,4 +1,4 @@
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions {
+namespace ListUpdaterEngine {
     public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct {
         internal string ie(__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb listItem, __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field, string value, out string termValue) {
             // This value is only a placeholder. Both taxonomy branches overwrite it from the field

@@ -22,7 +22,7 @@ using SPMetadataUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagemen
 using SPSystemDateUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPSystemDateUpdateType;
 using SPSystemUserUpdateType = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPSystemUserUpdateType;
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
 	public partial class TaskRunnerCore : n, __nd696e69bc17857f94b8e2375.C0mct
 	{

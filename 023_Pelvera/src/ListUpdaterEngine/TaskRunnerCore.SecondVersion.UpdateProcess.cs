@@ -1,4 +1,4 @@
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     using System;
     using System.Data;

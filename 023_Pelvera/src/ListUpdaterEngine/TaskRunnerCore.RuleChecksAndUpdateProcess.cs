@@ -1,4 +1,4 @@
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     using __nd696e69bc17857f94b8e2375;
     using System;

@@ -10,7 +10,7 @@ using Pelvera.DocKIT.Controls;
 
 #endregion
 
-namespace Pelvera.DocKIT.AllList.Updating.ProcessManagement.OtherVersions
+namespace ListUpdaterEngine
 {
     public partial class TaskRunnerCore : d, __nd696e69bc17857f94b8e2375.C0mct
     {
