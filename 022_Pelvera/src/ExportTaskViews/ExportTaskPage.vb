@@ -408,13 +408,13 @@ Partial Public Class ExportTaskPage
     ''' </summary>
     Private Sub LoadStatistics(ByVal writer As ay)
         Dim hasResult As Boolean = False
-        Dim taskData As nxZDiZ.j8osm = Nothing
+        Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
             writer.__n18006a0de48f6706eee95a87()
 
             Try
-                taskData = New nxZDiZ.j8osm(String.Empty, String.Empty, Nothing)
+                taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
                     taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
@@ -674,13 +674,13 @@ Partial Public Class ExportTaskPage
     ''' </summary>
     Private Sub LoadExportDetails(ByVal writer As ay)
         Dim hasResult As Boolean = False
-        Dim taskData As nxZDiZ.j8osm = Nothing
+        Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
             writer.__n18006a0de48f6706eee95a87()
 
             Try
-                taskData = New nxZDiZ.j8osm(String.Empty, String.Empty, Nothing)
+                taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
                     taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
@@ -1318,13 +1318,13 @@ Partial Public Class ExportTaskPage
     ''' </summary>
     Private Sub LoadLibrarySettings(ByVal writer As ay)
         Dim hasResult As Boolean = False
-        Dim taskData As nxZDiZ.j8osm = Nothing
+        Dim taskData As ListUpdaterEngine.TaskRunnerCore = Nothing
 
         Try
             writer.__n18006a0de48f6706eee95a87()
 
             Try
-                taskData = New nxZDiZ.j8osm(String.Empty, String.Empty, Nothing)
+                taskData = New ListUpdaterEngine.TaskRunnerCore(String.Empty, String.Empty, Nothing)
                 Dim resultFile As String = ActivityLogPath & MessageText.clr()
                 If IO.File.Exists(resultFile) Then
                     taskData.__nbc1a773b0e78cf16b97ba48a().ReadXml(resultFile)
@@ -1676,7 +1676,7 @@ Partial Public Class ExportTaskPage
                 ' to TaskReportPage.
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
-                settings.mWtCNZ(True)
+                settings.SetPaginate(True)
                 settings.__n83d33623089bb70891c175df().FilterString = MessageText.ckv()
                 settings.__n83d33623089bb70891c175df().Fields = MessageText.ckw()
                 dialog.dtw = settings.__n83d33623089bb70891c175df()
@@ -1692,7 +1692,7 @@ Partial Public Class ExportTaskPage
                 Dim dialog As New c.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
-                settings.mWtCNZ(True)
+                settings.SetPaginate(True)
                 settings.__n83d33623089bb70891c175df().FilterString = MessageText.cla()
                 settings.__n83d33623089bb70891c175df().Fields = MessageText.ckw()
                 dialog.dtw = settings.__n83d33623089bb70891c175df()
@@ -1706,7 +1706,7 @@ Partial Public Class ExportTaskPage
                 Dim dialog As New c.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
 
-                settings.mWtCNZ(True)
+                settings.SetPaginate(True)
                 ' The dialog opens only when the metadata file exists; otherwise a warning names
                 ' the missing path.
                 If IO.File.Exists(settings.Lookup.MetadataFile) Then
@@ -1724,7 +1724,7 @@ Partial Public Class ExportTaskPage
                 e.Cancel = True
                 Dim dialog As New c.LookupDialog
                 settings = TaskSettings.__n7c6805c69d6f2747d1d935f8(TaskName, TaskType, ActivityLogPath & MessageText.cku())
-                settings.mWtCNZ(True)
+                settings.SetPaginate(True)
                 ' Same as above for the batch file, with its own warning caption.
                 If IO.File.Exists(settings.BatchOptions.BatchFileName) Then
                     settings.Lookup.FileName = settings.BatchOptions.BatchFileName

@@ -1,4 +1,4 @@
-namespace nxZDiZ
+namespace ListUpdaterEngine
 {
     using System;
     using System.Collections.Generic;
