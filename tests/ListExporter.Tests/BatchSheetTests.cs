@@ -72,7 +72,7 @@ namespace ListExporter.Tests
             Assert.Equal("Documents", items.Rows[1][StringTable.Ќ()]);
         }
 
-        // Job 3's run counts the task's items before it exports them (ListExporter.9.2.cs:114); Mono has no OLE DB.
+        // Job 3's run counts the task's items before it exports them (ListExporter.Setup.cs:114); Mono has no OLE DB.
         [Fact]
         public void ItemsWorkbook_IsCountedWithoutOleDb()
         {

@@ -581,7 +581,7 @@ namespace ListExport
     }
 }
 
-// Members the engine reads in ListExporter.97.cs (of the same half) and beside it.
+// Members the engine reads in ListExporter.ItemFilters.cs (of the same half) and beside it.
 namespace ListExport
 {
     public partial class ListExporter

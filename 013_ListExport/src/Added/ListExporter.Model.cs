@@ -841,7 +841,7 @@ namespace ListExport
     {
         public static ViewColumns GetViewMetadataColumns(this __n9571a7e38acef1757c493517.ExportContext list) { return new ViewColumns(list); }
 
-        // The list as the engine's run tables record it (ListExporter.26): its url, title, web, status, error,
+        // The list as the engine's run tables record it (ListExporter.RunRecords): its url, title, web, status, error,
         // versioning and step.
         public static string __n9adad7cd7c18e76640cc5020(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetTitle(); }
         public static string __ne8c9393ff2519c6b3e0ef511(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetWebUrl(); }

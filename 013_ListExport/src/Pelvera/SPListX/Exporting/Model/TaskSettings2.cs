@@ -202,8 +202,8 @@ namespace Pelvera.SPListX.Exporting.Model
             // The same members under the names the export pages use.
             All = AllVersions,
             Latest = LatestVersion,
-            // The engine ListExporter's name for the first member: its IsVersionIncluded (.97) takes the branch
-            // that the same method of the other copy (ListExporter.19.cs) takes for AllVersions, and has its own
+            // The engine ListExporter's name for the first member: its IsVersionIncluded (ListExporter.ItemFilters) takes the branch
+            // that the same method of the other copy (ListExporter.OtherVersion.ItemFilters.cs) takes for AllVersions, and has its own
             // LatestVersion branch after the others.
             ExportLatestVersionOnly = AllVersions,
             // 014's names: a version range, a date range, major versions only (version id a multiple
