@@ -277,7 +277,7 @@ namespace Pelvera.SPListX.Exporting.Model
             Excel_XML = 7,
 
             // 015's other metadata page (MetadataExportPages/MetadataExportPage) offers an HTML file; no writer of this
-            // engine has a case for it (EvriBex/j8osm.2.5.cs:761, j8osm.11.cs:23): a run gets no metadata writer, hence no file.
+            // engine has a case for it (Pelvera/SPListX/Exporting/ListExporter.TaskRun.cs:761, ListExporter.MetadataWriterSetup.cs:23): a run gets no metadata writer, hence no file.
             HTML = 8
 
         }
