@@ -1,7 +1,7 @@
 Imports System.IO
 Imports App.ImportOptions
 Imports App.Strings
-Imports EvriBex
+Imports Pelvera.SPListX.Exporting
 Imports usynL
 Imports __na3baa5369d1786105fedee4c
 Imports __na963f81adc3205f5338c655e

@@ -1,4 +1,4 @@
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     using System;
     using System.Text;

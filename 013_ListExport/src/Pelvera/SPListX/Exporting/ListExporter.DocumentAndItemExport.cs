@@ -29,7 +29,7 @@ using System.Data.Sql;
 using System.Data.SqlClient;
 using System.Runtime.InteropServices;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm: u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
     

@@ -5,7 +5,7 @@ using System.Data;
 using System.Text;
 using Pelvera.SPListX.Exporting.Model;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
     {

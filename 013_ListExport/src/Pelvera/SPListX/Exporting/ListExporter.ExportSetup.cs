@@ -7,7 +7,7 @@ using Pelvera.SharePoint.Remoting;
 using Pelvera.SharePoint.Remoting.Search;
 using Pelvera.SharePoint.Remoting.UI;
 using Pelvera.SPListX.Exporting.Model;
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
     {

@@ -1,4 +1,4 @@
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
 	#region Reference
 	using System;

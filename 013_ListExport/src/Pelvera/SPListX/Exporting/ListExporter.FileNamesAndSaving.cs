@@ -12,7 +12,7 @@ using Pelvera.SPListX.Reporting.Model;
 using Pelvera.SPListX.Utilities;
 using Pelvera.SPListX.Exporting.BLL;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public class j8osm:u, __na963f81adc3205f5338c655e.C0mct,CMmdrZ
     {   

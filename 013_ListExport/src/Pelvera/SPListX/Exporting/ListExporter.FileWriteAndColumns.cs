@@ -1,7 +1,7 @@
 using System;
 using System.Data;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
     {

@@ -16,7 +16,7 @@ using Pelvera.SharePoint.Remoting.RequestManagement;
 using Pelvera.SPListX.Exporting.Model;
 using Pelvera.SPListX.CommonObjects;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
 	public class j8osm : u, C0mct, CMmdrZ
 	{

@@ -13,7 +13,7 @@ using __na963f81adc3205f5338c655e;
 using Pelvera.SPListX.Exporting.Model.MetadataOptions;
 using Pelvera.SharePoint.Remoting.RequestManagement;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : u, C0mct, CMmdrZ
     {

@@ -8,7 +8,7 @@ using System.Web.Services.Protocols;
 
 using Pelvera.SPListX.Exporting.Model;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
     {

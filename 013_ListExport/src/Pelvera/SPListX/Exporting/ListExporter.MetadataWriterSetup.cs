@@ -1,4 +1,4 @@
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
 	using __na20a411797ef57c2117596ae;
 	using System;

@@ -17,7 +17,7 @@ using static Pelvera.SPListX.Exporting.Model.Constants;
 
 
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
     {

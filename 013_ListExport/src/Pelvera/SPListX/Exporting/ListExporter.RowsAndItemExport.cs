@@ -14,7 +14,7 @@ using ListField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
 using ExportSession = __na963f81adc3205f5338c655e.__nb572e6d50f507556cf64d7e2;
 using PathValidator = __na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
     {

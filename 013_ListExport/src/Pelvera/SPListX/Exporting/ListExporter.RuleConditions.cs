@@ -6,7 +6,7 @@ using System.Text;
 using Pelvera.SPListX.Exporting.Model;
 using Pelvera.SharePoint.Remoting;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
     {        

@@ -4,7 +4,7 @@ using System.Linq;
 using System.Threading.Tasks;
 using Model = Pelvera.SPListX.Exporting.Model;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : j, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
     {

@@ -20,7 +20,7 @@ using System.Security;
 using System.Runtime.CompilerServices;
 using System.Collections.Concurrent;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
     {

@@ -32,7 +32,7 @@ using __n902e6cad8136d125afd41594;
 using __n4a8d11b7e72f15473abe5737;
 using __nc5b40f4aadf560ff967a4b8f;
 
-namespace EvriBex
+namespace Pelvera.SPListX.Exporting
 {
     public partial class j8osm : g, CMmdrZ, C0mct
     {
