@@ -7,7 +7,7 @@ namespace Pelvera.SPListX.Exporting {
     using __na20a411797ef57c2117596ae;
     using __n9571a7e38acef1757c493517;
 
-    public partial class j8osm : u, C0mct, CMmdrZ {
+    public partial class ListExporter : u, C0mct, CMmdrZ {
         internal partial class wiHAuZ : ac
         {
             /// <summary>
@@ -311,7 +311,7 @@ namespace Pelvera.SPListX.Exporting {
 
         internal class ad : ac
         {
-            internal ad(j8osm owner)
+            internal ad(ListExporter owner)
             {
                 this.packageCreatedDate = DateTime.Now;
                 this.packageModifiedDate = DateTime.Now;
@@ -1103,7 +1103,7 @@ namespace Pelvera.SPListX.Exporting {
 
             private string packagePath;
             private ZipArchive archive;
-            private j8osm owner;
+            private ListExporter owner;
             private DateTime packageModifiedDate;
             private DateTime packageCreatedDate;
             private string entryName;

@@ -23,12 +23,12 @@ namespace Pelvera.SPListX.Exporting
     using Pelvera.SharePoint.Remoting.RequestManagement;
     using Pelvera.SharePoint.Remoting.Search;
 
-    public partial class j8osm : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
     {
         private partial class j : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
         {            
             #region Internal constructor
-            internal j(j8osm collector, string url, string relativeUrl, 
+            internal j(ListExporter collector, string url, string relativeUrl, 
                 string viewFilesBasePath, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount)
             {
                 mj = collector;
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting
         private partial class k : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
         {
             #region Internal constructor
-            internal k(j8osm collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount, String exportlistName)
+            internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount, String exportlistName)
             {
                 mr = collector;
                 
@@ -754,7 +754,7 @@ namespace Pelvera.SPListX.Exporting
             /// Picks how search hits are handled: with buffering on they become rows in the
             /// collector's table, otherwise they go straight to processing.
             /// </summary>
-            internal l(j8osm collectorObject, String url, TT5nA searchQuery, SearchServiceType searchServiceType)
+            internal l(ListExporter collectorObject, String url, TT5nA searchQuery, SearchServiceType searchServiceType)
             {                
                 mz = collectorObject;
                 FHnhGZ = url;                
@@ -831,7 +831,7 @@ namespace Pelvera.SPListX.Exporting
             /// Holds the row collection of the collector's table ga; every hit becomes one row
             /// there.
             /// </summary>
-            internal m(j8osm collectorInstance)
+            internal m(ListExporter collectorInstance)
             {
                 IZSXLZ = collectorInstance.ga.Rows;
             }
@@ -851,7 +851,7 @@ namespace Pelvera.SPListX.Exporting
         internal partial class AWMQp : WEz83
         {
             #region Internal constructor
-            internal AWMQp(j8osm collectorInstance)
+            internal AWMQp(ListExporter collectorInstance)
             {                
                 nb = collectorInstance;
             }
@@ -876,7 +876,7 @@ namespace Pelvera.SPListX.Exporting
             /// Same query building as class j, but the view object is kept in yfvVX and read from
             /// there.
             /// </summary>
-            internal n(j8osm collector, string url, string relativeUrl, 
+            internal n(ListExporter collector, string url, string relativeUrl, 
                 string viewFilesBasePath, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount)
             {
                 ne = collector;

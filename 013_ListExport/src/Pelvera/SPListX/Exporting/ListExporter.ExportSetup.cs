@@ -9,14 +9,14 @@ using Pelvera.SharePoint.Remoting.UI;
 using Pelvera.SPListX.Exporting.Model;
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
     {
         /// <summary>
         /// Sets up the export of one list, folder or item and returns false to make the caller move
         /// on to the next one. Returns true in every other case, including when a step throws,
         /// because each try block only logs the exception.
         /// </summary>
-        private bool mBsTm(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 parentItem, j8osm.ah context)
+        private bool mBsTm(string sourceUrl, string exportPath, bool createListFolder, double progressValue, object source, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 parentItem, ListExporter.ah context)
         {
             bool filterFailed = false;
             bool folderCreated = false;

@@ -9,7 +9,7 @@ namespace Pelvera.SPListX.Exporting
 	using System.Globalization;
 	#endregion
 
-	public partial class j8osm : j, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+	public partial class ListExporter : j, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
 	{
 		#region Export
 
@@ -1044,7 +1044,7 @@ namespace Pelvera.SPListX.Exporting
 			Pelvera.SPListX.Exporting.Model.MetadataFormats format;
 			List<Pelvera.SPListX.Exporting.Model.MetadataFormats> customFormats;
 			Predicate<Pelvera.SPListX.Exporting.Model.MetadataFormats> formatMatch = null;
-			j8osm.aq columnScope = new j8osm.aq();
+			ListExporter.aq columnScope = new ListExporter.aq();
 			columnScope.yo = metadataColumn;
 			try
 			{

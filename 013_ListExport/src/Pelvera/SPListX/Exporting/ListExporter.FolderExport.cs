@@ -10,7 +10,7 @@ namespace Pelvera.SPListX.Exporting {
     using Pelvera.SPListX.Exporting;
     using System.Windows.Forms;
     using Pelvera.SharePoint.Remoting.RequestManagement;
-    public partial class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ {
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ {
         /// <summary>
         /// Rebuilds the chain of parent folders between the list root and the item's folder, so
         /// that an item exported before its folders still lands in a full local tree. Folder paths
@@ -152,7 +152,7 @@ namespace Pelvera.SPListX.Exporting {
                             // error while exporting one ancestor is logged, and the loop goes on
                             // to the next one. When that happens the failed path is not added to
                             // jq, so a later item can try it again.
-                            ExportFolder(entry.Value, false, true, entry.Key, entry.Key.Substring(entry.Key.LastIndexOf(bg.acq()) + 1), new j8osm.ah(targetUrl), ref folderCreated);
+                            ExportFolder(entry.Value, false, true, entry.Key, entry.Key.Substring(entry.Key.LastIndexOf(bg.acq()) + 1), new ListExporter.ah(targetUrl), ref folderCreated);
                             ExportFolderItem(entry.Value, entry.Key, entry.Value.__na125081a0ea7a5c88b26f709(), listId);
                             jq.Add(entry.Key);
                         } catch (System.Exception error) {
@@ -204,7 +204,7 @@ namespace Pelvera.SPListX.Exporting {
                             if (pendingContentType.StartsWith(bg.apd(), System.StringComparison.InvariantCultureIgnoreCase) && hw.Metadata.CreateMetadataFile) {
                                 ob(pendingEntry.Value, listId, pendingEntry.Key);
                             }
-                            ExportFolder(pendingEntry.Value, false, true, pendingEntry.Key, pendingEntry.Key.Substring(pendingEntry.Key.LastIndexOf(bg.acq()) + 1), new j8osm.ah(pendingTargetUrl), ref pendingCreated);
+                            ExportFolder(pendingEntry.Value, false, true, pendingEntry.Key, pendingEntry.Key.Substring(pendingEntry.Key.LastIndexOf(bg.acq()) + 1), new ListExporter.ah(pendingTargetUrl), ref pendingCreated);
                             ExportFolderItem(pendingEntry.Value, pendingEntry.Key, pendingEntry.Value.__na125081a0ea7a5c88b26f709(), listId);
                             jq.Add(pendingEntry.Key);
                         } catch (System.Exception pendingError) {
@@ -220,7 +220,7 @@ namespace Pelvera.SPListX.Exporting {
         /// the finally block resets succeeded. The shared counters mb, G5S1RZ, lt and ls are
         /// reported and then set back to zero for the next folder.
         /// </summary>
-        private bool ExportFolder(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, bool useItemStatus, bool createFolder, string folderPath, string folderName, j8osm.ah location, ref bool folderCreated) {
+        private bool ExportFolder(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, bool useItemStatus, bool createFolder, string folderPath, string folderName, ListExporter.ah location, ref bool folderCreated) {
             bool succeeded = true;
             try {
                 string errorMessage = string.Empty;
@@ -337,7 +337,7 @@ namespace Pelvera.SPListX.Exporting {
         /// callers go on to build their paths from it. It returns false only if an exception was
         /// thrown.
         /// </summary>
-        private bool ExportListRootFolder(bool createFolder, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, ref string folderPath, j8osm.ah location, ref bool folderCreated) {
+        private bool ExportListRootFolder(bool createFolder, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, ref string folderPath, ListExporter.ah location, ref bool folderCreated) {
             bool succeeded = false;
             bool folderRequested = false;
             System.Guid listId = list != null ? list.__n75d6f53eed260574c386292f() : System.Guid.Empty;
@@ -448,7 +448,7 @@ namespace Pelvera.SPListX.Exporting {
             __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType;
             string itemName;
             System.Func<string> permissionReader = null;
-            j8osm.be closure = new j8osm.be();
+            ListExporter.be closure = new ListExporter.be();
             closure.IKGNs = folder;
             closure.qZeRRZ = this;
             exportAsItem = false;
@@ -517,14 +517,14 @@ namespace Pelvera.SPListX.Exporting {
         /// reports its own counters through pp(), or through the folder request handler. It returns
         /// false when content import is turned off or limited to the top level, and true otherwise.
         /// </summary>
-        private bool ExportListContents(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, double progressShare, j8osm.ah location) {
+        private bool ExportListContents(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, double progressShare, ListExporter.ah location) {
             if (hw.FolderOptions.DoNotImportAnyContent) {
                 return false;
             }
             // Lists not of type 1 use the ae item request with no location. Type-1 lists take the
             // second branch, which uses the ab request tied to the location.
             if (!hw.FolderOptions.ImportFolderStructureOnly && bqj && exportItems && drDtpZ.__n44743630dc4ac83e8f128480() != 1 && umLokZ) {
-                j8osm.RT9we<j8osm.ae> itemRequest = null;
+                ListExporter.RT9we<ListExporter.ae> itemRequest = null;
                 kr = bg.apj();
                 ks = bg.apk();
                 E1WXf = displayName;
@@ -554,7 +554,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 try {
                     try {
-                        itemRequest = new j8osm.RT9we<j8osm.ae>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
+                        itemRequest = new ListExporter.RT9we<ListExporter.ae>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apl(), ex.Message);
@@ -572,7 +572,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
             } else if (!hw.FolderOptions.ImportFolderStructureOnly && bqj) {
                 if (exportItems && drDtpZ.__n44743630dc4ac83e8f128480() == 1 && umLokZ) {
-                    j8osm.RT9we<j8osm.ab> rootItemRequest = null;
+                    ListExporter.RT9we<ListExporter.ab> rootItemRequest = null;
                     kr = bg.apm();
                     ks = bg.brf();
                     E1WXf = displayName;
@@ -596,7 +596,7 @@ namespace Pelvera.SPListX.Exporting {
                     }
                     try {
                         try {
-                            rootItemRequest = new j8osm.RT9we<j8osm.ab>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                            rootItemRequest = new ListExporter.RT9we<ListExporter.ab>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                             hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
@@ -620,7 +620,7 @@ namespace Pelvera.SPListX.Exporting {
                 return false;
             }
             if (bqj && umLokZ && exportSubFolders) {
-                j8osm.RT9we<j8osm.iXBUKZ> folderRequest = null;
+                ListExporter.RT9we<ListExporter.iXBUKZ> folderRequest = null;
                 kr = bg.apo();
                 ks = bg.app();
                 E1WXf = displayName;
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 try {
                     try {
-                        folderRequest = new j8osm.RT9we<j8osm.iXBUKZ>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                        folderRequest = new ListExporter.RT9we<ListExporter.iXBUKZ>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});

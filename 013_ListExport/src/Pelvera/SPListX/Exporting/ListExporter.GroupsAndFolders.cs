@@ -12,7 +12,7 @@ namespace Pelvera.SPListX.Exporting
     using Pelvera.SharePoint.Remoting;
     using Pelvera.SharePoint.Remoting.RequestManagement;
 
-    public partial class j8osm : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
     {
         private void WriteGroupMembers(XmlTextWriter writer, string groupName)
         {
@@ -204,7 +204,7 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        private bool ExportFolder(string folderUrl, string destinationPath, bool createSubFolder, double level, object source, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 listItem, j8osm.i status)
+        private bool ExportFolder(string folderUrl, string destinationPath, bool createSubFolder, double level, object source, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 listItem, ListExporter.i status)
         {
             bool success = true;
             bool folderProcessed = false;
@@ -226,9 +226,9 @@ namespace Pelvera.SPListX.Exporting
             bool exportListDirectly;
             __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 listSettings;
             string listFileName, itemFolderName;
-            j8osm.j itemRequest;
-            j8osm.n alternateItemRequest;
-            j8osm.k folderRequest;
+            ListExporter.j itemRequest;
+            ListExporter.n alternateItemRequest;
+            ListExporter.k folderRequest;
             clImz = string.Empty;
             ew = 0;
             ev = 0;
@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    itemRequest = new j8osm.j(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
+                                    itemRequest = new ListExporter.j(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
                                     fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, itemRequest, false);
                                 }
                                 catch (Exception ex)
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    alternateItemRequest = new j8osm.n(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
+                                    alternateItemRequest = new ListExporter.n(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
                                     fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, alternateItemRequest, false);
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
@@ -691,7 +691,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             try
                             {
-                                folderRequest = new j8osm.k(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
+                                folderRequest = new ListExporter.k(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
                                 fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportFolders, folderRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)

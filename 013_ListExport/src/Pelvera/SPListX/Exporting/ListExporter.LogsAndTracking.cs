@@ -15,7 +15,7 @@ using Pelvera.SharePoint.Remoting.RequestManagement;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class j8osm : u, C0mct, CMmdrZ
+    public partial class ListExporter : u, C0mct, CMmdrZ
     {
         #region Model Events
 
@@ -813,7 +813,7 @@ namespace Pelvera.SPListX.Exporting
         /// <summary>
         /// The static constructor sets gn and go once, before any instance is used.
         /// </summary>
-        static j8osm()
+        static ListExporter()
         {
             gn = bg.ahe();
             go = bg.ahf();

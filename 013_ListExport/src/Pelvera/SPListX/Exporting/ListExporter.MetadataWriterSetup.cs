@@ -7,7 +7,7 @@ namespace Pelvera.SPListX.Exporting
 	using System.IO;
 	using Pelvera.SharePoint.Remoting.RequestManagement;
 	
-	public partial class j8osm
+	public partial class ListExporter
 	{
 		internal class z : w
 		{

@@ -22,7 +22,7 @@ namespace Pelvera.SPListX.Exporting
     /// <summary>
     /// This class is a core class which implements the .SPLIstX suite exporting functionalities.
     /// </summary>
-    public partial class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
     {
         private partial class ae : aa
         {
@@ -188,7 +188,7 @@ namespace Pelvera.SPListX.Exporting
             /// <param name="destinationUrl"> URL of the destination.</param>
             /// <param name="parentENodePath"> The parentENode path.</param>
             public void Prepare(
-                j8osm runnerCore,
+                ListExporter runnerCore,
                 __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 sourceList,
                 __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view,
                 string destinationUrl, string parentENodePath
@@ -552,7 +552,7 @@ namespace Pelvera.SPListX.Exporting
 
         internal partial class af : WEz83
         {
-            internal af(j8osm runnerCore)
+            internal af(ListExporter runnerCore)
             {
                 // The Rows collection is captured once. Every hit is added to the runner's hx
                 // table as it was at construction.
@@ -580,7 +580,7 @@ namespace Pelvera.SPListX.Exporting
 
         internal partial class AWMQp : WEz83
         {
-            internal AWMQp(j8osm runnerCore)
+            internal AWMQp(ListExporter runnerCore)
             {
                 ub = runnerCore;
             }
@@ -608,7 +608,7 @@ namespace Pelvera.SPListX.Exporting
         private partial class ag : __nb4d7df16034c50d179745818.IIPHnZ, __n8831e52a606fea458d2c00e5.dgJFgZ,
                            __n8831e52a606fea458d2c00e5.__nf0dd661e32956137fd58a1ea, __n8831e52a606fea458d2c00e5.weXdf
         {
-            internal ag(j8osm core, string url, __nb4d7df16034c50d179745818.TT5nA query,
+            internal ag(ListExporter core, string url, __nb4d7df16034c50d179745818.TT5nA query,
                         Pelvera.SharePoint.Remoting.Search.SearchServiceType serviceType)
             {
                 ud = core;
@@ -622,11 +622,11 @@ namespace Pelvera.SPListX.Exporting
                 // afterwards has no effect on this instance.
                 if (core.hw.SearchRuleSettings.EnableSearchBuffering)
                 {
-                    ue = new j8osm.af(core);
+                    ue = new ListExporter.af(core);
                 }
                 else
                 {
-                    ue = new j8osm.AWMQp(core);
+                    ue = new ListExporter.AWMQp(core);
                 }
             }
 

@@ -17,7 +17,7 @@ namespace Pelvera.SPListX.Exporting
     /// <summary>
     /// SharePoint Object Model based export class.
     /// </summary>
-    public partial class j8osm : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
     {
         /// <summary>
         /// Writes the current item's outcome into the tracking table and then saves the whole
@@ -166,7 +166,7 @@ namespace Pelvera.SPListX.Exporting
         /// <param name="implementItemLevelSecurity"> Implement item level security</param>
         /// <param name="exportCurrentAndPreviousDocumentSetVersions">Export all document set versions</param>
         /// <param name="folderRelativeURL">ParentFolderRelativeURL</param>
-        public j8osm(string siteUrl, string pIdentifier, string pExportConfigFile, ICredentials userCredentials, bool implementItemLevelSecurity, bool exportCurrentAndPreviousDocumentSetVersions, string folderRelativeURL)
+        public ListExporter(string siteUrl, string pIdentifier, string pExportConfigFile, ICredentials userCredentials, bool implementItemLevelSecurity, bool exportCurrentAndPreviousDocumentSetVersions, string folderRelativeURL)
             : base(siteUrl, pIdentifier, pExportConfigFile, userCredentials)
         {
             // Every field starts at a known value, either empty or a constant, so the first

@@ -3,7 +3,7 @@ namespace Pelvera.SPListX.Exporting
 	using __na20a411797ef57c2117596ae;
 	using System;
 	using System.IO;
-	public partial class j8osm
+	public partial class ListExporter
 	{
 		internal class Difmn : w
 		{
@@ -11,7 +11,7 @@ namespace Pelvera.SPListX.Exporting
 			/// The runner core is held for the whole export and all status fields are written back
 			/// to it.
 			/// </summary>
-			internal Difmn(j8osm c)
+			internal Difmn(ListExporter c)
 			{
 				tc = c;
 			}
@@ -92,19 +92,19 @@ namespace Pelvera.SPListX.Exporting
 							// an exhausted evaluation limit.
 							if (!tc.bqm)
 							{
-								tc.mh = j8osm.ExportResult.CouldntContinue;
+								tc.mh = ListExporter.ExportResult.CouldntContinue;
 							}
 							else if (tc.bqn)
 							{
-								tc.mh = j8osm.ExportResult.InCompleteByCancellation;
+								tc.mh = ListExporter.ExportResult.InCompleteByCancellation;
 							}
 							else if (!__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ())
 							{
-								tc.mh = j8osm.ExportResult.InCompleteByEvalLimit;
+								tc.mh = ListExporter.ExportResult.InCompleteByEvalLimit;
 							}
 							else
 							{
-								tc.mh = j8osm.ExportResult.Complete;
+								tc.mh = ListExporter.ExportResult.Complete;
 							}
 						}
 					}
@@ -134,7 +134,7 @@ namespace Pelvera.SPListX.Exporting
 						tc.AkYR6();
 					}
 					// A finished run reports aep when HFGYp is above zero and aeq otherwise.
-					if ((j8osm.ExportResult.Complete == tc.mh) || (j8osm.ExportResult.CompletedWithFailures == tc.mh))
+					if ((ListExporter.ExportResult.Complete == tc.mh) || (ListExporter.ExportResult.CompletedWithFailures == tc.mh))
 					{
 						if (tc.HFGYp > 0)
 						{
@@ -145,15 +145,15 @@ namespace Pelvera.SPListX.Exporting
 							tc.kx = bg.aeq();
 						}
 					}
-					else if (tc.mh == j8osm.ExportResult.CouldntContinue)
+					else if (tc.mh == ListExporter.ExportResult.CouldntContinue)
 					{
 						tc.kx = bg.aep();
 					}
-					else if (tc.mh == j8osm.ExportResult.InCompleteByEvalLimit)
+					else if (tc.mh == ListExporter.ExportResult.InCompleteByEvalLimit)
 					{
 						tc.kx = bg.aer();
 					}
-					else if (tc.mh == j8osm.ExportResult.InCompleteByCancellation)
+					else if (tc.mh == ListExporter.ExportResult.InCompleteByCancellation)
 					{
 						tc.kx = bg.aes();
 					}

@@ -22,14 +22,14 @@ using System.Collections.Concurrent;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public class j8osm : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
     {
         /// <summary>
         /// Exports each site into exportPath. It returns Break as soon as one site stops on
         /// cancellation or the evaluation limit, and None otherwise. An exception on one site is
         /// logged and the loop continues with the next site.
         /// </summary>
-        private j8osm.ProcessState ProcessSites(__n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193 sites, string exportPath, ref string sourcePath, ref string currentUrl, string contentType)
+        private ListExporter.ProcessState ProcessSites(__n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193 sites, string exportPath, ref string sourcePath, ref string currentUrl, string contentType)
         {
             string sitePath = string.Empty;
             try
@@ -95,8 +95,8 @@ namespace Pelvera.SPListX.Exporting
                                 hw.FolderOptions.CreateRootFolder = true;
                                 try
                                 {
-                                    if (ProcessCurrentSite(sitePath) == j8osm.ProcessState.Break)
-                                        return j8osm.ProcessState.Break;
+                                    if (ProcessCurrentSite(sitePath) == ListExporter.ProcessState.Break)
+                                        return ListExporter.ProcessState.Break;
                                 }
                                 finally
                                 {
@@ -131,14 +131,14 @@ namespace Pelvera.SPListX.Exporting
             {
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bap(), ex.Message);
             }
-            return j8osm.ProcessState.None;
+            return ListExporter.ProcessState.None;
         }
         /// <summary>
         /// Exports the site held in drDtpZ according to the type its URL resolves to, and records
         /// the outcome in mh. It returns Break only on cancellation or the evaluation limit.
         /// Exceptions are logged and give None.
         /// </summary>
-        internal j8osm.ProcessState ProcessCurrentSite(string sitePath)
+        internal ListExporter.ProcessState ProcessCurrentSite(string sitePath)
         {
             try
             {
@@ -373,20 +373,20 @@ namespace Pelvera.SPListX.Exporting
                 // site.
                 if (mh == ExportResult.InCompleteByEvalLimit || mh == ExportResult.InCompleteByCancellation)
                 {
-                    return j8osm.ProcessState.Break;
+                    return ListExporter.ProcessState.Break;
                 }
             }
             catch (Exception ex)
             {
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bam(), ex.Message);
             }
-            return j8osm.ProcessState.None;
+            return ListExporter.ProcessState.None;
         }
         /// <summary>
         /// Exports one search hit. When objectType is the default value, the object is resolved
         /// from KSsPu first. Failures are logged and give None.
         /// </summary>
-        internal j8osm.ProcessState ProcessSearchResult(string sitePath, RemoteObjectType objectType, object remoteObject)
+        internal ListExporter.ProcessState ProcessSearchResult(string sitePath, RemoteObjectType objectType, object remoteObject)
         {
             try
             {
@@ -618,14 +618,14 @@ namespace Pelvera.SPListX.Exporting
                 rj();
                 if (mh == ExportResult.InCompleteByEvalLimit || mh == ExportResult.InCompleteByCancellation)
                 {
-                    return j8osm.ProcessState.Break;
+                    return ListExporter.ProcessState.Break;
                 }
             }
             catch (Exception ex)
             {
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.agi(), ex.Message);
             }
-            return j8osm.ProcessState.None;
+            return ListExporter.ProcessState.None;
         }
         /// <summary>
         /// Releases per-run resources in order: the reader, then the ho and hp state, then the site

@@ -34,7 +34,7 @@ using __nc5b40f4aadf560ff967a4b8f;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class j8osm : g, CMmdrZ, C0mct
+    public partial class ListExporter : g, CMmdrZ, C0mct
     {
         /// <summary>
         /// Runs the export for the configured root URL and sets fl and the status text ec. It

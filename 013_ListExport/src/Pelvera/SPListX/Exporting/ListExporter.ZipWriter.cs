@@ -7,7 +7,7 @@ namespace Pelvera.SPListX.Exporting
 	using DocumentFormat.OpenXml.Packaging;
 	using __n9571a7e38acef1757c493517;
 
-	public partial class j8osm
+	public partial class ListExporter
 	{
 		internal class wiHAuZ : ac
 		{
@@ -15,7 +15,7 @@ namespace Pelvera.SPListX.Exporting
 			/// The runner core keeps the ZIP package open itself, so the methods of this class do
 			/// no work.
 			/// </summary>
-			internal wiHAuZ(j8osm c)
+			internal wiHAuZ(ListExporter c)
 			{
 				to = c;
 			}
