@@ -767,7 +767,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else
                 {
-                    na = new AWMQp(collectorObject);
+                    na = new DirectSearchSink(collectorObject);
                 }
             }
             #endregion
@@ -848,10 +848,10 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        internal partial class AWMQp : WEz83
+        internal partial class DirectSearchSink : WEz83
         {
             #region Internal constructor
-            internal AWMQp(ListExporter collectorInstance)
+            internal DirectSearchSink(ListExporter collectorInstance)
             {                
                 nb = collectorInstance;
             }

@@ -578,9 +578,9 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        internal partial class AWMQp : WEz83
+        internal partial class DirectSearchSink : WEz83
         {
-            internal AWMQp(ListExporter runnerCore)
+            internal DirectSearchSink(ListExporter runnerCore)
             {
                 ub = runnerCore;
             }
@@ -626,7 +626,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 else
                 {
-                    ue = new ListExporter.AWMQp(core);
+                    ue = new ListExporter.DirectSearchSink(core);
                 }
             }
 

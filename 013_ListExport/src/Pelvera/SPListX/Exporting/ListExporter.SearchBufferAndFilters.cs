@@ -1009,7 +1009,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 var sortedRows = from searchResultRow in ga.AsEnumerable() orderby searchResultRow.Field<string>(b.ar.vj()) select searchResultRow;
-                AWMQp searchResultDispatcher = new AWMQp(this);
+                DirectSearchSink searchResultDispatcher = new DirectSearchSink(this);
 
                 foreach (DataRow searchResultRow in sortedRows)
                 {
