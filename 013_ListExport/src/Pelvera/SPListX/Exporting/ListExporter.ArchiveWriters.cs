@@ -8,7 +8,7 @@ namespace Pelvera.SPListX.Exporting {
     using __n9571a7e38acef1757c493517;
 
     public partial class ListExporter : u, C0mct, CMmdrZ {
-        internal partial class wiHAuZ : ac
+        internal partial class FileExportWriter : ac
         {
             /// <summary>
             /// This builds the full local path for one file, or one version of it, and stores it in

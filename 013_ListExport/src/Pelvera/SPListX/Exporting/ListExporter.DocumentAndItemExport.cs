@@ -166,7 +166,7 @@ namespace Pelvera.SPListX.Exporting
                                     }
                                     else
                                     {
-                                        writer = new wiHAuZ(this);
+                                        writer = new FileExportWriter(this);
 
                                         writer.OpenOrCreate(System.IO.Path.Combine(folderPath, fileName));
                                     }

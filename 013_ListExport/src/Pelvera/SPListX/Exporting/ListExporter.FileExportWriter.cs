@@ -9,13 +9,13 @@ namespace Pelvera.SPListX.Exporting
 
 	public partial class ListExporter
 	{
-		internal class wiHAuZ : ac
+		internal class FileExportWriter : ac
 		{
 			/// <summary>
 			/// The runner core keeps the ZIP package open itself, so the methods of this class do
 			/// no work.
 			/// </summary>
-			internal wiHAuZ(ListExporter c)
+			internal FileExportWriter(ListExporter c)
 			{
 				to = c;
 			}
