@@ -200,7 +200,7 @@ namespace a {
                         // prepared just above.
                         result = new ListItemExportTask.FallbackItemExporter(vl, handler, vj);
                     } else {
-                        handler = new ListItemExportTask.iXBUKZ();
+                        handler = new ListItemExportTask.FilesAndFoldersHandler();
                         handler.Prepare(vj, drDtpZ, vh);
                         result = new ListItemExportTask.FallbackItemExporter(vl, vj);
                     }

@@ -620,7 +620,7 @@ namespace Pelvera.SPListX.Exporting {
                 return false;
             }
             if (bqj && umLokZ && exportSubFolders) {
-                ListExporter.RT9we<ListExporter.iXBUKZ> folderRequest = null;
+                ListExporter.RT9we<ListExporter.FilesAndFoldersHandler> folderRequest = null;
                 kr = bg.apo();
                 ks = bg.app();
                 E1WXf = displayName;
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 try {
                     try {
-                        folderRequest = new ListExporter.RT9we<ListExporter.iXBUKZ>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                        folderRequest = new ListExporter.RT9we<ListExporter.FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});

@@ -737,7 +737,7 @@ namespace Pelvera.SPListX.Exporting
                     // checkFolderPermissions, which gates the item requests, is not used here.
                     if (bnl && umLokZ == true && itemsHavePermissions)
                     {
-                        RT9we<iXBUKZ> foldersRequest = null;
+                        RT9we<FilesAndFoldersHandler> foldersRequest = null;
                         dm = be.aup();
                         dn = be.auq();
                         E1WXf = tempList;
@@ -775,7 +775,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         try
                         {
-                            foldersRequest = new RT9we<iXBUKZ>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                            foldersRequest = new RT9we<FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                 drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
                             hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
                         }

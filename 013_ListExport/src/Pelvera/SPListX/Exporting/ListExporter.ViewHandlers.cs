@@ -323,12 +323,12 @@ namespace Pelvera.SPListX.Exporting
 		/// <summary>
 		///     This class is responsible for exporting files and folders in document library.
 		/// </summary>
-		private class iXBUKZ : aa
+		private class FilesAndFoldersHandler : aa
 		{
 			/// <summary>
 			/// A zero tk means the first Export call still has to read the total count.
 			/// </summary>
-			public iXBUKZ()
+			public FilesAndFoldersHandler()
 			{
 				bIbmf = string.Empty;
 				tk = 0;
