@@ -7,7 +7,7 @@ namespace Pelvera.SPListX.Exporting
     using Pelvera.SharePoint.Remoting.Search;
     using Pelvera.SPListX.Exporting.Model;
 
-    public partial class ExportWizard : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ExportWizard : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         #region Private_Methods
 

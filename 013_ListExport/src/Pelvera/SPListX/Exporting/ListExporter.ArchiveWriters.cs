@@ -7,7 +7,7 @@ namespace Pelvera.SPListX.Exporting {
     using __na20a411797ef57c2117596ae;
     using __n9571a7e38acef1757c493517;
 
-    public partial class ListExporter : u, C0mct, CMmdrZ {
+    public partial class ListExporter : u, C0mct, IMetadataTracker {
         internal partial class FileExportWriter : ac
         {
             /// <summary>

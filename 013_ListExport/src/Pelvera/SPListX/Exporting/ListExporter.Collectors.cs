@@ -23,7 +23,7 @@ namespace Pelvera.SPListX.Exporting
     using Pelvera.SharePoint.Remoting.RequestManagement;
     using Pelvera.SharePoint.Remoting.Search;
 
-    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         private partial class j : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
         {            

@@ -31,7 +31,7 @@ using System.Runtime.InteropServices;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter: u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter: u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
     
     {
 

@@ -7,7 +7,7 @@ using Pelvera.SPListX.Exporting.Model;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         /// <summary>
         /// Verify the export condition based on rules specified (Various types of condition can be specified)

@@ -9,7 +9,7 @@ using Pelvera.SharePoint.Remoting.UI;
 using Pelvera.SPListX.Exporting.Model;
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
     {
         /// <summary>
         /// Sets up the export of one list, folder or item and returns false to make the caller move

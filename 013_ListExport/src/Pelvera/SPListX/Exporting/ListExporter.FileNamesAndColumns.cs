@@ -9,7 +9,7 @@ namespace Pelvera.SPListX.Exporting
 	using System.Globalization;
 	#endregion
 
-	public partial class ListExporter : j, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+	public partial class ListExporter : j, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
 	{
 		#region Export
 

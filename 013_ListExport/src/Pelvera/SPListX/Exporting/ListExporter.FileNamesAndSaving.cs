@@ -14,7 +14,7 @@ using Pelvera.SPListX.Exporting.BLL;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public class ListExporter:u, __na963f81adc3205f5338c655e.C0mct,CMmdrZ
+    public class ListExporter:u, __na963f81adc3205f5338c655e.C0mct,IMetadataTracker
     {   
         /// <summary>
         /// Copies every attachment of one item into folderPath, or into a subfolder named from

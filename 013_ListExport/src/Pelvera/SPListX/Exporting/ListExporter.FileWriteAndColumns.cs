@@ -3,7 +3,7 @@ using System.Data;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         /// <summary>
         /// Writes one file or one file version to targetPath and sets the status fields (bWxRE, ec,

@@ -9,7 +9,7 @@ namespace Pelvera.SPListX.Exporting
     using Pelvera.SPListX.Exporting.Model;
     using Pelvera.SharePoint.Remoting.RequestManagement;
 
-    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         /// <summary>
         /// Builds the basic filter text from the export rules and stores it in hv. It changes each

@@ -10,7 +10,7 @@ namespace Pelvera.SPListX.Exporting {
     using Pelvera.SPListX.Exporting;
     using System.Windows.Forms;
     using Pelvera.SharePoint.Remoting.RequestManagement;
-    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ {
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker {
         /// <summary>
         /// Rebuilds the chain of parent folders between the list root and the item's folder, so
         /// that an item exported before its folders still lands in a full local tree. Folder paths

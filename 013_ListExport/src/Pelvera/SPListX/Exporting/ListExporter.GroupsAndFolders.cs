@@ -12,7 +12,7 @@ namespace Pelvera.SPListX.Exporting
     using Pelvera.SharePoint.Remoting;
     using Pelvera.SharePoint.Remoting.RequestManagement;
 
-    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         private void WriteGroupMembers(XmlTextWriter writer, string groupName)
         {

@@ -18,7 +18,7 @@ using Pelvera.SPListX.CommonObjects;
 
 namespace Pelvera.SPListX.Exporting
 {
-	public class ListExporter : u, C0mct, CMmdrZ
+	public class ListExporter : u, C0mct, IMetadataTracker
 	{
 		private void InitializeColumns(__n91f896a55e0fb7e0201555a4 context)
 		{

@@ -6,7 +6,7 @@ using System.Linq;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
     {
         /// <summary>
         /// Method to write the XML file in XML mode

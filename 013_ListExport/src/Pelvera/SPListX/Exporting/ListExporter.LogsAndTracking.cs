@@ -15,7 +15,7 @@ using Pelvera.SharePoint.Remoting.RequestManagement;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : u, C0mct, CMmdrZ
+    public partial class ListExporter : u, C0mct, IMetadataTracker
     {
         #region Model Events
 

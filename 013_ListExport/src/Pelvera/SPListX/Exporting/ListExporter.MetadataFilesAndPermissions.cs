@@ -10,7 +10,7 @@ using Pelvera.SPListX.Exporting.Model;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
     {
         /// <summary>
         /// Resolves an address to a remote object. Returns null on any failure, and the failure

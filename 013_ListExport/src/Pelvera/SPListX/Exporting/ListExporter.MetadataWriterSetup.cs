@@ -23,10 +23,10 @@ namespace Pelvera.SPListX.Exporting
 						switch (st.hw.Metadata.MetadataFileFormat)
 						{
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.CSV:
-								st.A8vZiZ = new aj((CMmdrZ)st);
+								st.A8vZiZ = new aj((IMetadataTracker)st);
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.MDB:
-								st.A8vZiZ = new iks19Z((CMmdrZ)st);
+								st.A8vZiZ = new iks19Z((IMetadataTracker)st);
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XLSX:
 								// The buffered writer is used unless this run matches the value
@@ -35,7 +35,7 @@ namespace Pelvera.SPListX.Exporting
 								// before.
 								if ((st.ZLQ3L == bg.aex()) && (!(st.hw.SearchRuleSettings.EnableSearchBuffering)))
 								{
-									st.A8vZiZ = new imJFq((CMmdrZ)st);
+									st.A8vZiZ = new imJFq((IMetadataTracker)st);
 								}
 								else
 								{
@@ -43,10 +43,10 @@ namespace Pelvera.SPListX.Exporting
 								}
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XML:
-								st.A8vZiZ = new jeeGe((CMmdrZ)st);
+								st.A8vZiZ = new jeeGe((IMetadataTracker)st);
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XMLDTD:
-								st.A8vZiZ = new NaK7n((CMmdrZ)st);
+								st.A8vZiZ = new NaK7n((IMetadataTracker)st);
 								break;
 						}
 						string metadataFileName = bg.aey();

@@ -22,7 +22,7 @@ namespace Pelvera.SPListX.Exporting
     /// <summary>
     /// This class is a core class which implements the .SPLIstX suite exporting functionalities.
     /// </summary>
-    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
     {
         private partial class ae : aa
         {

@@ -19,7 +19,7 @@ using static Pelvera.SPListX.Exporting.Model.Constants;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
     {
         /// <summary>
         /// Writes the built-in properties into the pending row, creating the row if needed. It does

@@ -16,7 +16,7 @@ using PathValidator = __na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         #region "Metadata Export"
 

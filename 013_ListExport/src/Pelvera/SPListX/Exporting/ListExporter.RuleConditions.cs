@@ -8,7 +8,7 @@ using Pelvera.SharePoint.Remoting;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
     {        
         /// <summary>
         /// Builds the condition text in hf from the where-rules of the given list. Each rule's

@@ -6,7 +6,7 @@ using Model = Pelvera.SPListX.Exporting.Model;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : j, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : j, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         /// <summary>
         /// Decides whether one list item or one earlier version gets exported, creates its folder,

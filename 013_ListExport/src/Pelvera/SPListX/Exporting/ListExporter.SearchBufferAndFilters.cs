@@ -17,7 +17,7 @@ namespace Pelvera.SPListX.Exporting
     /// <summary>
     /// SharePoint Object Model based export class.
     /// </summary>
-    public partial class ListExporter : g, CMmdrZ, __na963f81adc3205f5338c655e.C0mct
+    public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
     {
         /// <summary>
         /// Writes the current item's outcome into the tracking table and then saves the whole

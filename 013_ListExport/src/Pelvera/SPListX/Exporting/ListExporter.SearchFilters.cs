@@ -13,7 +13,7 @@ using Pelvera.SPListX.Exporting.Model;
 using Pelvera.SPListX.Exporting;
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
     {
         /// <summary>
         /// Turns the user's item or folder rules into the filter text in clImz. With an advanced

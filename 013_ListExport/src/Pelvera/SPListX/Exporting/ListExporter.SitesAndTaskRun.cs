@@ -22,7 +22,7 @@ using System.Collections.Concurrent;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, CMmdrZ
+    public class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
     {
         /// <summary>
         /// Exports each site into exportPath. It returns Break as soon as one site stops on

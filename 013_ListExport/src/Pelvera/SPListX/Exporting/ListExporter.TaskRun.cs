@@ -34,7 +34,7 @@ using __nc5b40f4aadf560ff967a4b8f;
 
 namespace Pelvera.SPListX.Exporting
 {
-    public partial class ListExporter : g, CMmdrZ, C0mct
+    public partial class ListExporter : g, IMetadataTracker, C0mct
     {
         /// <summary>
         /// Runs the export for the configured root URL and sets fl and the status text ec. It
@@ -759,13 +759,13 @@ namespace Pelvera.SPListX.Exporting
 
                             switch (fz.Metadata.MetadataFileFormat)
                             {
-                                case MetadataOptions.MetadataFileType.CSV: A8vZiZ = new ab((CMmdrZ)this); break;
-                                case MetadataOptions.MetadataFileType.MDB: A8vZiZ = new iks19Z((CMmdrZ)this); break;
+                                case MetadataOptions.MetadataFileType.CSV: A8vZiZ = new ab((IMetadataTracker)this); break;
+                                case MetadataOptions.MetadataFileType.MDB: A8vZiZ = new iks19Z((IMetadataTracker)this); break;
                                 // The XLSX writer imJFq is used only in the bam mode with search
                                 // buffering off. Every other XLSX case uses Mou8UZ.
                                 case MetadataOptions.MetadataFileType.XLSX: if (ZLQ3L == b.ar.bam() && !fz.SearchRuleSettings.EnableSearchBuffering)
-                                        A8vZiZ = new imJFq((CMmdrZ)this); else A8vZiZ = new Mou8UZ(this); break;
-                                case MetadataOptions.MetadataFileType.XML: A8vZiZ = new NaK7n((CMmdrZ)this); break;
+                                        A8vZiZ = new imJFq((IMetadataTracker)this); else A8vZiZ = new Mou8UZ(this); break;
+                                case MetadataOptions.MetadataFileType.XML: A8vZiZ = new NaK7n((IMetadataTracker)this); break;
                             }
                             fileScope.y55asZ = string.Empty;
                             if (!String.IsNullOrEmpty(viewScope.Bmtde))
