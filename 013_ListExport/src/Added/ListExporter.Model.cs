@@ -22,9 +22,9 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>The lists of a web that a list rule selected.</summary>
-    public partial class U1yeJZ : NodeCollection
+    public partial class WebListCollection : NodeCollection
     {
-        public U1yeJZ(IEnumerable items) : base(items)
+        public WebListCollection(IEnumerable items) : base(items)
         {
         }
     }
@@ -334,19 +334,19 @@ namespace ListExport
         public static SPVersion __nb51a80b70327edd44be69cbd(this ListNode node) { return node.Web.Version; }
 
         /// <summary>The lists of the web.</summary>
-        public static U1yeJZ Fi3xsZ(this ListNode node)
+        public static WebListCollection Fi3xsZ(this ListNode node)
         {
             List<ExportContext> lists = new List<ExportContext>();
             foreach (SPList list in node.Web.Lists) lists.Add(new ExportContext(list));
-            return new U1yeJZ(lists);
+            return new WebListCollection(lists);
         }
 
         /// <summary>The lists of the web that the CAML query selects (all of them where it selects none).</summary>
-        public static U1yeJZ __n8a6a254d3c7a65a15dbc8b2c(this ListNode node, string query)
+        public static WebListCollection __n8a6a254d3c7a65a15dbc8b2c(this ListNode node, string query)
         {
             List<ExportContext> lists = new List<ExportContext>();
             foreach (SPList list in node.Web.Lists) lists.Add(new ExportContext(list));
-            return new U1yeJZ(lists);
+            return new WebListCollection(lists);
         }
 
         /// <summary>The sub-webs.</summary>

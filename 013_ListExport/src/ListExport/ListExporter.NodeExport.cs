@@ -209,7 +209,7 @@ namespace ListExport
             {
                 ResetCounters();
 
-                __n9571a7e38acef1757c493517.U1yeJZ oLists = null;
+                __n9571a7e38acef1757c493517.WebListCollection oLists = null;
 
                 #region if (ExportSettings.ListRuleSettings.ApplyExportCondition == true)
                 // When a list rule applies, oLists is narrowed by the built query; an empty query

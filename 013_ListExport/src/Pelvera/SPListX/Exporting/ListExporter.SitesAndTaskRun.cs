@@ -35,7 +35,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 rl();
-                __n9571a7e38acef1757c493517.U1yeJZ webs;
+                __n9571a7e38acef1757c493517.WebListCollection webs;
                 webs = null;
                 if (hw.ListRuleSettings.ApplyExportCondition == true)
                 {
