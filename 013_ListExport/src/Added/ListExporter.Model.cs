@@ -759,7 +759,7 @@ namespace ListExport
 namespace __n9571a7e38acef1757c493517
 {
     /// <summary>A version label ("2.1") as a version.</summary>
-    public static class ZhUaAZ
+    public static class VersionLabelValue
     {
         public static System.Version __n22fe675f5c16046c8ba132da(string label)
         {

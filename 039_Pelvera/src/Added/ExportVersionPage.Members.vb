@@ -3,7 +3,7 @@
 ' its version text.
 Namespace __n9571a7e38acef1757c493517
 
-    Public NotInheritable Class ZhUaAZ
+    Public NotInheritable Class VersionLabelValue
 
         Private ReadOnly _version As Version
 
@@ -12,28 +12,28 @@ Namespace __n9571a7e38acef1757c493517
         End Sub
 
         ''' <summary>The version of a label ("1", "2.5", …); a label that is no version reads as 0.0.0.0.</summary>
-        Public Shared Function __n22fe675f5c16046c8ba132da(ByVal label As String) As ZhUaAZ
-            Return New ZhUaAZ(Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.VersionHelper.GetVersion(label))
+        Public Shared Function __n22fe675f5c16046c8ba132da(ByVal label As String) As VersionLabelValue
+            Return New VersionLabelValue(Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.VersionHelper.GetVersion(label))
         End Function
 
-        Public Shared Operator =(ByVal left As ZhUaAZ, ByVal right As ZhUaAZ) As Boolean
+        Public Shared Operator =(ByVal left As VersionLabelValue, ByVal right As VersionLabelValue) As Boolean
             Return left._version = right._version
         End Operator
 
-        Public Shared Operator <>(ByVal left As ZhUaAZ, ByVal right As ZhUaAZ) As Boolean
+        Public Shared Operator <>(ByVal left As VersionLabelValue, ByVal right As VersionLabelValue) As Boolean
             Return Not left = right
         End Operator
 
-        Public Shared Operator >(ByVal left As ZhUaAZ, ByVal right As ZhUaAZ) As Boolean
+        Public Shared Operator >(ByVal left As VersionLabelValue, ByVal right As VersionLabelValue) As Boolean
             Return left._version > right._version
         End Operator
 
-        Public Shared Operator <(ByVal left As ZhUaAZ, ByVal right As ZhUaAZ) As Boolean
+        Public Shared Operator <(ByVal left As VersionLabelValue, ByVal right As VersionLabelValue) As Boolean
             Return left._version < right._version
         End Operator
 
         Public Overrides Function Equals(ByVal obj As Object) As Boolean
-            Dim other As ZhUaAZ = TryCast(obj, ZhUaAZ)
+            Dim other As VersionLabelValue = TryCast(obj, VersionLabelValue)
             Return other IsNot Nothing AndAlso other._version = _version
         End Function
 

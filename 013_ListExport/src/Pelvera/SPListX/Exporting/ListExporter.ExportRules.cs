@@ -344,13 +344,13 @@ namespace Pelvera.SPListX.Exporting
                          ExportVersionType.SpecificVersions)
             {
                 // Both ends of the range are inclusive. The bounds are converted from text by
-                // ZhUaAZ before comparison. For example, with a range from 1.0 to 2.0, both 1.0
+                // VersionLabelValue before comparison. For example, with a range from 1.0 to 2.0, both 1.0
                 // and 2.0 qualify.
                 return (version >=
-                       __n9571a7e38acef1757c493517.ZhUaAZ.__n22fe675f5c16046c8ba132da
+                       __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da
                            (fz.FileOptions.VersionStartRange.ToString()) &&
                        version <=
-                       __n9571a7e38acef1757c493517.ZhUaAZ.__n22fe675f5c16046c8ba132da(fz.FileOptions.VersionEndRange.ToString
+                       __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(fz.FileOptions.VersionEndRange.ToString
                            ()));
             }
             if (canExport && fz.FileOptions.VersionType ==

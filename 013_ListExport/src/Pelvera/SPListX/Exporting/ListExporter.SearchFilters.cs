@@ -297,8 +297,8 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The range includes both ends. The bounds are parsed from the start and end range
                 // values of the settings.
-                return ((vn >= __n9571a7e38acef1757c493517.ZhUaAZ.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionStartRange.ToString())
-                    && vn <= __n9571a7e38acef1757c493517.ZhUaAZ.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionEndRange.ToString())));
+                return ((vn >= __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionStartRange.ToString())
+                    && vn <= __n9571a7e38acef1757c493517.VersionLabelValue.__n22fe675f5c16046c8ba132da(hw.FileOptions.VersionEndRange.ToString())));
             }
             else if (bProceed && hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions)
             {
