@@ -150,7 +150,7 @@ namespace ExportHostModel
     }
 
     /// <summary>The export handler the engine ListExporter creates for its run (none of its members are called).</summary>
-    public class mjAlQ
+    public class ExportEventSource
     {
     }
 }

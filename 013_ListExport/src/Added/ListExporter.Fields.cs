@@ -47,7 +47,7 @@ namespace ListExport
         private ExportWriterBase _exportedFile;
         private string _exportedFileName;
         private string _exportError;
-        private ExportHostModel.mjAlQ _exportHandler;
+        private ExportHostModel.ExportEventSource _exportHandler;
         /// <summary>The task's settings (_taskoptions, loaded by RunTask) under the names the export steps read them by.</summary>
         private TaskSettings _exportSettings { get { return _taskoptions; } set { _taskoptions = value; } }
         private bool _hasFileLength;

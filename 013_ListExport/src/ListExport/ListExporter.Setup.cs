@@ -30,7 +30,7 @@ namespace ListExport
         {
             // These defaults must be set before SetupServices and CreateTables run at the end of
             // the constructor.
-            this.searchServiceType = SearchServiceType.ManagedSearchService; this.assetId = string.Empty; _exportHandler = new ExportHostModel.mjAlQ();
+            this.searchServiceType = SearchServiceType.ManagedSearchService; this.assetId = string.Empty; _exportHandler = new ExportHostModel.ExportEventSource();
             this.currentUserDomain = string.Empty; this.exportUserName = string.Empty; this.itemPathNewName = "";
             this.userDomain = string.Empty; this.userToImpersonate = string.Empty; this.isItemCountFetchComplete = true; this.ListViews = new List<ListViewInformation>();
             this.currentSearchCondition = ""; this.listTemplate = StringTable.ReadText293(); this.versionLimit = 1; this.exportSettingsFilePath = string.Empty;

@@ -345,7 +345,7 @@ namespace nxZDiZ
         /// <summary>
         /// Event source used to report the progress of the task
         /// </summary>
-        public __nd696e69bc17857f94b8e2375.mjAlQ TaskRunnerEventSource
+        public __nd696e69bc17857f94b8e2375.ExportEventSource TaskRunnerEventSource
         {
             get
             {

@@ -247,7 +247,7 @@ namespace nxZDiZ
             GC4gBZ = "";
             iu = DocKITListManagement12.SPContentApprovalStatusType.Pending;
             iv = "";
-            C2TRfZ = new mjAlQ();
+            C2TRfZ = new ExportEventSource();
             TBRI1Z = string.Empty;
             jh = string.Empty;
             jo = "";

@@ -617,7 +617,7 @@ namespace nxZDiZ
 		/// <summary>
         /// module TaskRunnerEventSource
         /// </summary>
-        public __nd696e69bc17857f94b8e2375.mjAlQ TaskRunnerEventSource
+        public __nd696e69bc17857f94b8e2375.ExportEventSource TaskRunnerEventSource
         {
             get
             {
