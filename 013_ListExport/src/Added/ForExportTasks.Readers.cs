@@ -1,11 +1,11 @@
-// The source-sheet readers of 014's SharePointListExporter (Pa3cjZ.CsvFileReader and OpenXmlSheetReader, missing
+// The source-sheet readers of 014's SharePointListExporter (SheetReaders.CsvFileReader and OpenXmlSheetReader, missing
 // from the first commit) and the ItemSource members that hold them. The engine opens the reader for the sheet's
 // file type, hands it to the item source, and then reads one data row a page: a CSV file record by record through
 // the program's TextReader, a workbook sheet through OpenXmlManager.
 using System.Data;
 using Pelvera.Windows.Application.Data;
 
-namespace Pa3cjZ
+namespace SheetReaders
 {
     public class CsvFileReader
     {
@@ -69,10 +69,10 @@ namespace App.ExportFilters
     public partial class ItemSource
     {
         /// <summary>The reader of a CSV source, set by the engine.</summary>
-        public Pa3cjZ.CsvFileReader Reader { get; set; }
+        public SheetReaders.CsvFileReader Reader { get; set; }
 
         /// <summary>The reader of a workbook source, set by the engine.</summary>
-        public Pa3cjZ.OpenXmlSheetReader OpenXMLReader { get; set; }
+        public SheetReaders.OpenXmlSheetReader OpenXMLReader { get; set; }
 
         /// <summary>Loads the one data row at the 0-based index through the reader the engine set.</summary>
         public void ReadPage(int startIndex)

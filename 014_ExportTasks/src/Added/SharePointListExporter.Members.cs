@@ -109,8 +109,8 @@ namespace ExportTasks
 
         // The readers of the task's source sheet (OpenSourceReader opens the one for the file type) and the
         // task-wide item database (CreateDatabaseAsync).
-        private Pa3cjZ.CsvFileReader csvReader;
-        private Pa3cjZ.OpenXmlSheetReader sheetReader;
+        private SheetReaders.CsvFileReader csvReader;
+        private SheetReaders.OpenXmlSheetReader sheetReader;
         private SqliteWriter itemDatabase;
         private ThrottleLimiter throttleLimiter;
 

@@ -45,8 +45,8 @@ namespace ExportTasks
             maxFolderNameLength = 15;
             sourceSiteUrlToProxySiteUrl = new ConcurrentDictionary<string, string>();
             exportResult = ExportResult.Complete;
-            csvReader = new Pa3cjZ.CsvFileReader();
-            sheetReader = new Pa3cjZ.OpenXmlSheetReader();
+            csvReader = new SheetReaders.CsvFileReader();
+            sheetReader = new SheetReaders.OpenXmlSheetReader();
             runnerEventSource = new RunnerEventSource();
             counters = new ExportCounters();
             transferStatistics = new TransferStatistics();
@@ -1833,7 +1833,7 @@ namespace ExportTasks
                 {
                     totalRowCount = base.settings.GetSearchSource().GetTotalRowCount();
 
-                    csvReader = new Pa3cjZ.CsvFileReader();
+                    csvReader = new SheetReaders.CsvFileReader();
                     csvReader.Open(base.settings.GetSearchSource().FileName);
 
                     base.settings.GetSearchSource().Reader = csvReader;
@@ -1845,14 +1845,14 @@ namespace ExportTasks
                     // and anything else is read as CSV.
                     if (base.settings.GetSourceFile().FileName.EndsWith(StringTable.DecodeAt5916Len10(), StringComparison.InvariantCultureIgnoreCase))
                     {
-                        sheetReader = new Pa3cjZ.OpenXmlSheetReader();
+                        sheetReader = new SheetReaders.OpenXmlSheetReader();
                         sheetReader.Open(base.settings.GetSourceFile().FileName, base.settings.GetSourceFile().SheetName);
 
                         base.settings.GetSourceFile().OpenXMLReader = sheetReader;
                     }
                     else
                     {
-                        csvReader = new Pa3cjZ.CsvFileReader();
+                        csvReader = new SheetReaders.CsvFileReader();
                         csvReader.Open(base.settings.GetSourceFile().FileName);
 
                         base.settings.GetSourceFile().Reader = csvReader;

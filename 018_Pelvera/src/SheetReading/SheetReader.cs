@@ -35,7 +35,7 @@ namespace SheetReading {
 					}
 					System.Data.DataTable tempDataTable = fieldContent.ContentTable;
 					Contracts.ReaderOptions reader = new Contracts.ReaderOptions();
-					Pa3cjZ.TableFileReader.XufqjZ(fieldContent.FileName, reader.__n7ad174279e48c03a8958ff8e(), ref tempDataTable, ref strMessage);
+					SheetReaders.TableFileReader.XufqjZ(fieldContent.FileName, reader.__n7ad174279e48c03a8958ff8e(), ref tempDataTable, ref strMessage);
 					fieldContent.ContentTable = tempDataTable;
 					// Accepting changes marks the loaded rows Unchanged, so a later delete leaves
 					// an original version that AddRow can read.
@@ -44,7 +44,7 @@ namespace SheetReading {
 						fieldContent.ContentTable.Columns[App.Migration.Strings.ªњ()].AutoIncrement = false;
 					}
 				} else {
-					fieldContent.ContentTable = Pa3cjZ.WorkbookReader.__na6ef1e51e6f1236497c60285(fieldContent.FileName, sheetName, ref strMessage);
+					fieldContent.ContentTable = SheetReaders.WorkbookReader.__na6ef1e51e6f1236497c60285(fieldContent.FileName, sheetName, ref strMessage);
 				}
 				isError = true;
 			} catch(System.Exception exp) {
@@ -81,7 +81,7 @@ namespace SheetReading {
 					if(startIndex == 0) {
 						count++;
 					}
-					fieldContent.ContentTable = Pa3cjZ.WorkbookReader.__na6ef1e51e6f1236497c60285(fieldContent.FileName, fieldContent.SheetName, startIndex + 1, count, ref strMessage);
+					fieldContent.ContentTable = SheetReaders.WorkbookReader.__na6ef1e51e6f1236497c60285(fieldContent.FileName, fieldContent.SheetName, startIndex + 1, count, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 					isError = true;
@@ -89,7 +89,7 @@ namespace SheetReading {
 			} else {
 				try {
 					string fileNameTemp = fieldContent.FileName;
-                    fieldContent.ContentTable = Pa3cjZ.TableFileReader.XufqjZ(fileNameTemp, reader.__n7ad174279e48c03a8958ff8e(), startIndex + 1, count, ref strMessage);
+                    fieldContent.ContentTable = SheetReaders.TableFileReader.XufqjZ(fileNameTemp, reader.__n7ad174279e48c03a8958ff8e(), startIndex + 1, count, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҖ(), exp.Message);
 					isError = true;
@@ -162,14 +162,14 @@ namespace SheetReading {
 				isError = true;
 			} else if(System.IO.Path.GetExtension(fieldContent.FileName).Equals(App.Migration.Strings.bzz(), System.StringComparison.InvariantCultureIgnoreCase)) {
 				try {
-                    count = Pa3cjZ.WorkbookReader.__nca44371d43233502944d7ab6(fieldContent.FileName, fieldContent.SheetName, ref strMessage);
+                    count = SheetReaders.WorkbookReader.__nca44371d43233502944d7ab6(fieldContent.FileName, fieldContent.SheetName, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªҒ(), exp.Message);
 					isError = true;
 				}
 			} else {
 				try {
-					count = Pa3cjZ.TableFileReader.__n8810e84ff28171d30e6db192(fieldContent.FileName, ref strMessage);
+					count = SheetReaders.TableFileReader.__n8810e84ff28171d30e6db192(fieldContent.FileName, ref strMessage);
 				} catch(System.Exception exp) {
 					Logging.ExportLogger.eWkNW().WriteToLog(App.Migration.Strings.ªґ(), App.Migration.Strings.ªғ(), exp.Message);
 					isError = true;

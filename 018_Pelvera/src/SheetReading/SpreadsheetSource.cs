@@ -20,8 +20,8 @@ namespace SheetReading {
 		private bool isLoaded;
 		private System.Data.OleDb.OleDbConnection connection;
 		private System.Data.OleDb.OleDbDataAdapter dataAdapter;
-		private Pa3cjZ.TableFileReader reader;
-		private Pa3cjZ.WorkbookReader openXmlReader;
+		private SheetReaders.TableFileReader reader;
+		private SheetReaders.WorkbookReader openXmlReader;
 
 
 		/// <summary>
@@ -476,12 +476,12 @@ namespace SheetReading {
 		/// ReadPage(int) reads delimited files through this instance, so it must be set before
 		/// paging.
 		/// </summary>
-		public Pa3cjZ.TableFileReader Reader
+		public SheetReaders.TableFileReader Reader
 		{
 			get { return reader; }
 			set { reader = value; }
 		}
-		public Pa3cjZ.WorkbookReader OpenXmlReader {
+		public SheetReaders.WorkbookReader OpenXmlReader {
 			get { return openXmlReader; }
 			set { openXmlReader = value; }
 		}
