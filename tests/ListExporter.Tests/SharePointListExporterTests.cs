@@ -40,7 +40,7 @@ namespace ListExporter.Tests
                 { "2", new Dictionary<string, string> { { "Title", "budget.xlsx" } } }
             };
 
-            iGdx4.ExportSession writer = iGdx4.ExportSession.Open(path, format, workbook, "Shared Documents", null);
+            MetadataFileWriters.ExportSession writer = MetadataFileWriters.ExportSession.Open(path, format, workbook, "Shared Documents", null);
             writer.Create();
             writer.Initialize();
             writer.WriteColumnHeaders(columns);
@@ -68,7 +68,7 @@ namespace ListExporter.Tests
                 { "1", new Dictionary<string, string> { { "Title", "readme.txt" }, { "Modified", "2026-01-15" } } }
             };
 
-            iGdx4.ExportSession writer = iGdx4.ExportSession.Open(path, MetadataOptions.MetadataFileType.XLSX, workbook, "Shared Documents", null);
+            MetadataFileWriters.ExportSession writer = MetadataFileWriters.ExportSession.Open(path, MetadataOptions.MetadataFileType.XLSX, workbook, "Shared Documents", null);
             writer.Create();
             writer.Initialize();
             writer.WriteColumnHeaders(columns);

@@ -60,7 +60,7 @@ namespace ExportTasks
         // whether the run goes on, the statistics log, the per-site recorder, and the folder of files in progress.
         internal ConcurrentDictionary<int, ResolutionCaches> ResolutionCachesByIndex => pageCaches;
 
-        internal ConcurrentDictionary<string, iGdx4.ExportSession> MetadataFilesByKey => openSessions;
+        internal ConcurrentDictionary<string, MetadataFileWriters.ExportSession> MetadataFilesByKey => openSessions;
 
         internal ConcurrentDictionary<string, string> MetadataFilePaths => sourceSiteUrlToProxySiteUrl;
 

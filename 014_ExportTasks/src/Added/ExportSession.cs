@@ -1,4 +1,4 @@
-// The metadata file writer base iGdx4.ExportSession (missing from the first commit), written from its callers in
+// The metadata file writer base MetadataFileWriters.ExportSession (missing from the first commit), written from its callers in
 // 014. The CSV, XML and spreadsheet writers each override the create, append, header and close steps under the
 // names of their own version (CreateFile/BeginDocument/BeginWorkbook, ...); the callers call the steps under the
 // names of theirs (Create/xSuCzZ, OpenForAppend/__nd565..., Initialize/__n3490..., WriteColumnHeaders/__n90dd...,
@@ -9,7 +9,7 @@ using System.Threading.Tasks;
 using ExcelExport;
 using Pelvera.SPListX.Exporting.Model;
 
-namespace iGdx4
+namespace MetadataFileWriters
 {
     internal abstract class ExportSession
     {

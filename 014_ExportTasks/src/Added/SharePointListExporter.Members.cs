@@ -102,7 +102,7 @@ namespace ExportTasks
         private string logFolderPath;
         private ConcurrentDictionary<string, string> sourceSiteUrlToProxySiteUrl;
         private ConcurrentDictionary<int, ResolutionCaches> pageCaches;
-        private ConcurrentDictionary<string, iGdx4.ExportSession> openSessions;
+        private ConcurrentDictionary<string, MetadataFileWriters.ExportSession> openSessions;
         private ExportCounters counters;
         private TransferStatistics transferStatistics;
         private RunnerEventSource runnerEventSource;

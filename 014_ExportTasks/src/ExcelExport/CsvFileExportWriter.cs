@@ -7,7 +7,7 @@ using Converters;
 using Diagnostics2;
 using App.Resources;
 using ExportApi;
-using iGdx4;
+using MetadataFileWriters;
 using ExportTasks;
 using Pelvera.SPListX.Exporting.Model;
 

@@ -14,7 +14,7 @@ namespace ExcelExport
     /// <summary>
     /// Writes export data to an Excel workbook
     /// </summary>
-    internal class SpreadsheetWriter : iGdx4.ExportSession
+    internal class SpreadsheetWriter : MetadataFileWriters.ExportSession
     {
         #region variable declaration
         /// <summary>

@@ -13,7 +13,7 @@ namespace ExcelExport
     /// Writes rows as XML elements under a root element named from lm. A later run can reopen the
     /// file and add rows in front of the root's closing tag.
     /// </summary>
-    internal class XmlExportWriter : iGdx4.ExportSession
+    internal class XmlExportWriter : MetadataFileWriters.ExportSession
     {
         byte[] closingTag;
         XmlTextWriter writer;

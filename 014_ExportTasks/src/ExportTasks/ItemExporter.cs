@@ -22,7 +22,7 @@ using Diagnostics2;
 using ExcelExport;
 using ExportApi;
 using FileSystem;
-using iGdx4;
+using MetadataFileWriters;
 using PermissionExport;
 
 

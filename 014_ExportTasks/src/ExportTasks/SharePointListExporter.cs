@@ -37,7 +37,7 @@ namespace ExportTasks
             : base(sourceLoginName, sourceSiteUrl, sourceClientEncryptedPassword, credentials, sourceAuthenticationMode)
         {
 
-            openSessions = new ConcurrentDictionary<string, global::iGdx4.ExportSession>();
+            openSessions = new ConcurrentDictionary<string, global::MetadataFileWriters.ExportSession>();
             pageCaches = new ConcurrentDictionary<int, ResolutionCaches>();
             sourceDomain = string.Empty;
             workerCount = Environment.ProcessorCount * 2;
@@ -1334,7 +1334,7 @@ namespace ExportTasks
             }
         }
 
-        internal ConcurrentDictionary<string, global::iGdx4.ExportSession> OpenSessions
+        internal ConcurrentDictionary<string, global::MetadataFileWriters.ExportSession> OpenSessions
         {
             get { return openSessions; }
         }
