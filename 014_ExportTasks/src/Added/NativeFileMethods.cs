@@ -60,7 +60,7 @@ namespace d
 
         /// <summary>WIN32_FIND_DATA; akb and akc are the high and low halves of the file size.</summary>
         [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Unicode)]
-        internal struct GFCYH
+        internal struct WIN32_FIND_DATA
         {
             public uint dwFileAttributes;
             public System.Runtime.InteropServices.ComTypes.FILETIME ftCreationTime;
@@ -116,7 +116,7 @@ namespace d
 
         /// <summary>FindFirstFileW: the file's find data (its size among them).</summary>
         [DllImport("kernel32.dll", EntryPoint = "FindFirstFileW", CharSet = CharSet.Unicode, SetLastError = true)]
-        internal static extern SafeFileHandle EENMA(string lpFileName, out GFCYH lpFindFileData);
+        internal static extern SafeFileHandle EENMA(string lpFileName, out WIN32_FIND_DATA lpFindFileData);
 
         /// <summary>CopyFileW.</summary>
         [DllImport("kernel32.dll", EntryPoint = "CopyFileW", CharSet = CharSet.Unicode, SetLastError = true)]

@@ -276,7 +276,7 @@ namespace FileSystem
             {
                 if (filepath.Length >= NativeFileMethods.lb)
                 {
-                    NativeFileMethods.GFCYH ofilesize;
+                    NativeFileMethods.WIN32_FIND_DATA ofilesize;
                     fileHandle = NativeFileMethods.EENMA(ToExtendedPath(filepath), out ofilesize);
 
                     int lastError = Marshal.GetLastWin32Error();
