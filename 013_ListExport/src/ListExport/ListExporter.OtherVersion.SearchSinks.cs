@@ -8,7 +8,7 @@ namespace ListExport
 {
     public partial class ListExporter : ExporterBase, ExportContracts.IExportTask, IExportContext
     {
-        internal class BufferedSearchSink : WEz83
+        internal class BufferedSearchSink : ISearchResultDispatcher
         {
             private DataRowCollection rows;
 
@@ -39,7 +39,7 @@ namespace ListExport
             }
         }
 
-        internal class DirectSearchSink : WEz83
+        internal class DirectSearchSink : ISearchResultDispatcher
         {
             private ListExporter exporter;
 
@@ -64,7 +64,7 @@ namespace ListExport
             private string url;
             private __nb4d7df16034c50d179745818.SearchRequestBase searchQuery;
             private SearchServiceType serviceType;
-            private WEz83 sink;
+            private ISearchResultDispatcher sink;
 
             internal SearchCollector(ListExporter objList, string sourceUrl, __nb4d7df16034c50d179745818.SearchRequestBase query, SearchServiceType type)
             {

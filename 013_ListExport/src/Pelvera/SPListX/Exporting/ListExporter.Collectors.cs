@@ -824,7 +824,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        internal partial class m : WEz83
+        internal partial class m : ISearchResultDispatcher
         {
             #region Internal constructor
             /// <summary>
@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region WEz83 Implementation
+            #region ISearchResultDispatcher Implementation
 
             public void DispatchSearchResult(String title, String path, String createdDate, String modifiedDate)
             {
@@ -848,7 +848,7 @@ namespace Pelvera.SPListX.Exporting
             #endregion
         }
 
-        internal partial class DirectSearchSink : WEz83
+        internal partial class DirectSearchSink : ISearchResultDispatcher
         {
             #region Internal constructor
             internal DirectSearchSink(ListExporter collectorInstance)
@@ -857,7 +857,7 @@ namespace Pelvera.SPListX.Exporting
             }
             #endregion
 
-            #region WEz83 Implementation
+            #region ISearchResultDispatcher Implementation
 
             public void DispatchSearchResult(String title, String path, String createdDate, String modifiedDate)
             {

@@ -550,7 +550,7 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        internal partial class af : WEz83
+        internal partial class af : ISearchResultDispatcher
         {
             internal af(ListExporter runnerCore)
             {
@@ -578,7 +578,7 @@ namespace Pelvera.SPListX.Exporting
             }
         }
 
-        internal partial class DirectSearchSink : WEz83
+        internal partial class DirectSearchSink : ISearchResultDispatcher
         {
             internal DirectSearchSink(ListExporter runnerCore)
             {
