@@ -5,13 +5,13 @@ namespace Pelvera.SPListX.Exporting
 	using System.IO;
 	public partial class ListExporter
 	{
-		internal class Difmn : w
+		internal class SearchResultExporter : w
 		{
 			/// <summary>
 			/// The runner core is held for the whole export and all status fields are written back
 			/// to it.
 			/// </summary>
-			internal Difmn(ListExporter c)
+			internal SearchResultExporter(ListExporter c)
 			{
 				tc = c;
 			}
