@@ -524,7 +524,7 @@ namespace Pelvera.SPListX.Exporting {
             // Lists not of type 1 use the ae item request with no location. Type-1 lists take the
             // second branch, which uses the ab request tied to the location.
             if (!hw.FolderOptions.ImportFolderStructureOnly && bqj && exportItems && drDtpZ.__n44743630dc4ac83e8f128480() != 1 && umLokZ) {
-                ListExporter.RT9we<ListExporter.ae> itemRequest = null;
+                ListExporter.ListCollector<ListExporter.ae> itemRequest = null;
                 kr = bg.apj();
                 ks = bg.apk();
                 E1WXf = displayName;
@@ -554,7 +554,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 try {
                     try {
-                        itemRequest = new ListExporter.RT9we<ListExporter.ae>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
+                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apl(), ex.Message);
@@ -572,7 +572,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
             } else if (!hw.FolderOptions.ImportFolderStructureOnly && bqj) {
                 if (exportItems && drDtpZ.__n44743630dc4ac83e8f128480() == 1 && umLokZ) {
-                    ListExporter.RT9we<ListExporter.ab> rootItemRequest = null;
+                    ListExporter.ListCollector<ListExporter.ab> rootItemRequest = null;
                     kr = bg.apm();
                     ks = bg.brf();
                     E1WXf = displayName;
@@ -596,7 +596,7 @@ namespace Pelvera.SPListX.Exporting {
                     }
                     try {
                         try {
-                            rootItemRequest = new ListExporter.RT9we<ListExporter.ab>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                             hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
@@ -620,7 +620,7 @@ namespace Pelvera.SPListX.Exporting {
                 return false;
             }
             if (bqj && umLokZ && exportSubFolders) {
-                ListExporter.RT9we<ListExporter.FilesAndFoldersHandler> folderRequest = null;
+                ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler> folderRequest = null;
                 kr = bg.apo();
                 ks = bg.app();
                 E1WXf = displayName;
@@ -646,7 +646,7 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 try {
                     try {
-                        folderRequest = new ListExporter.RT9we<ListExporter.FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});

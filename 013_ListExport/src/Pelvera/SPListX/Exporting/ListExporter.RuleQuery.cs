@@ -597,7 +597,7 @@ namespace Pelvera.SPListX.Exporting
                         // value (not 1 versus exactly 1) selects them.
                         if (checkFolderPermissions && drDtpZ.__n44743630dc4ac83e8f128480() != 1 && umLokZ == true)
                         {
-                            RT9we<t> itemsRequest = null;
+                            ListCollector<t> itemsRequest = null;
                             dm = be.auj();
                             dn = be.auk();
                             E1WXf = tempList;
@@ -640,7 +640,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             try
                             {
-                                itemsRequest = new RT9we<t>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                itemsRequest = new ListCollector<t>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                     drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
                             }
@@ -666,7 +666,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (checkFolderPermissions && drDtpZ.__n44743630dc4ac83e8f128480() == 1 && umLokZ == true)
                         {
-                            RT9we<p> userItemsRequest = null;
+                            ListCollector<p> userItemsRequest = null;
                             dm = be.aum();
                             dn = be.aun();
                             E1WXf = tempList;
@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             try
                             {
-                                userItemsRequest = new RT9we<p>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                userItemsRequest = new ListCollector<p>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                     drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
                             }
@@ -737,7 +737,7 @@ namespace Pelvera.SPListX.Exporting
                     // checkFolderPermissions, which gates the item requests, is not used here.
                     if (bnl && umLokZ == true && itemsHavePermissions)
                     {
-                        RT9we<FilesAndFoldersHandler> foldersRequest = null;
+                        ListCollector<FilesAndFoldersHandler> foldersRequest = null;
                         dm = be.aup();
                         dn = be.auq();
                         E1WXf = tempList;
@@ -775,7 +775,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         try
                         {
-                            foldersRequest = new RT9we<FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
                                 drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
                             hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
                         }
