@@ -22,9 +22,9 @@ namespace __n9571a7e38acef1757c493517
     }
 
     /// <summary>The lists of a web that a list rule selected.</summary>
-    public partial class U1yeJZ : NodeCollection
+    public partial class WebListCollection : NodeCollection
     {
-        public U1yeJZ(IEnumerable items) : base(items)
+        public WebListCollection(IEnumerable items) : base(items)
         {
         }
     }
@@ -334,19 +334,19 @@ namespace ListExport
         public static SPVersion __nb51a80b70327edd44be69cbd(this ListNode node) { return node.Web.Version; }
 
         /// <summary>The lists of the web.</summary>
-        public static U1yeJZ Fi3xsZ(this ListNode node)
+        public static WebListCollection Fi3xsZ(this ListNode node)
         {
             List<ExportContext> lists = new List<ExportContext>();
             foreach (SPList list in node.Web.Lists) lists.Add(new ExportContext(list));
-            return new U1yeJZ(lists);
+            return new WebListCollection(lists);
         }
 
         /// <summary>The lists of the web that the CAML query selects (all of them where it selects none).</summary>
-        public static U1yeJZ __n8a6a254d3c7a65a15dbc8b2c(this ListNode node, string query)
+        public static WebListCollection __n8a6a254d3c7a65a15dbc8b2c(this ListNode node, string query)
         {
             List<ExportContext> lists = new List<ExportContext>();
             foreach (SPList list in node.Web.Lists) lists.Add(new ExportContext(list));
-            return new U1yeJZ(lists);
+            return new WebListCollection(lists);
         }
 
         /// <summary>The sub-webs.</summary>
@@ -759,7 +759,7 @@ namespace ListExport
 namespace __n9571a7e38acef1757c493517
 {
     /// <summary>A version label ("2.1") as a version.</summary>
-    public static class ZhUaAZ
+    public static class VersionLabelValue
     {
         public static System.Version __n22fe675f5c16046c8ba132da(string label)
         {
@@ -841,7 +841,7 @@ namespace ListExport
     {
         public static ViewColumns GetViewMetadataColumns(this __n9571a7e38acef1757c493517.ExportContext list) { return new ViewColumns(list); }
 
-        // The list as the engine's run tables record it (ListExporter.26): its url, title, web, status, error,
+        // The list as the engine's run tables record it (ListExporter.RunRecords): its url, title, web, status, error,
         // versioning and step.
         public static string __n9adad7cd7c18e76640cc5020(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetTitle(); }
         public static string __ne8c9393ff2519c6b3e0ef511(this __n9571a7e38acef1757c493517.ExportContext list) { return list.GetWebUrl(); }

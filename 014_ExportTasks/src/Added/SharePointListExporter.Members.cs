@@ -102,15 +102,15 @@ namespace ExportTasks
         private string logFolderPath;
         private ConcurrentDictionary<string, string> sourceSiteUrlToProxySiteUrl;
         private ConcurrentDictionary<int, ResolutionCaches> pageCaches;
-        private ConcurrentDictionary<string, iGdx4.ExportSession> openSessions;
+        private ConcurrentDictionary<string, MetadataFileWriters.ExportSession> openSessions;
         private ExportCounters counters;
         private TransferStatistics transferStatistics;
         private RunnerEventSource runnerEventSource;
 
         // The readers of the task's source sheet (OpenSourceReader opens the one for the file type) and the
         // task-wide item database (CreateDatabaseAsync).
-        private Pa3cjZ.CsvFileReader csvReader;
-        private Pa3cjZ.OpenXmlSheetReader sheetReader;
+        private SheetReaders.CsvFileReader csvReader;
+        private SheetReaders.OpenXmlSheetReader sheetReader;
         private SqliteWriter itemDatabase;
         private ThrottleLimiter throttleLimiter;
 

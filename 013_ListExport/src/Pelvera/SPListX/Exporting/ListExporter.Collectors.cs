@@ -1,0 +1,1206 @@
+namespace Pelvera.SPListX.Exporting
+{
+    using BtMNGZ;
+    using b = BtMNGZ.ar;
+    using __nb4d7df16034c50d179745818;
+    using __n8831e52a606fea458d2c00e5;
+    using __na20a411797ef57c2117596ae;
+    using __n9571a7e38acef1757c493517;
+    using jDxyR;
+    using Lrplb;
+    using t;
+    using System;
+    using System.Xml;
+    using System.Data;
+    using System.IO;
+    using System.Text;
+    using System.Linq;
+    using System.Windows.Forms;
+    using System.Reflection.Emit;
+    using System.Runtime.InteropServices;
+    using System.DirectoryServices;
+    using Pelvera.SharePoint.Remoting;
+    using Pelvera.SharePoint.Remoting.RequestManagement;
+    using Pelvera.SharePoint.Remoting.Search;
+
+    public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
+    {
+        private partial class j : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        {            
+            #region Internal constructor
+            internal j(ListExporter collector, string url, string relativeUrl, 
+                string viewFilesBasePath, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount)
+            {
+                mj = collector;
+                
+                FHnhGZ = url;
+                mh = relativeUrl;
+                mi = viewFilesBasePath;
+                                
+                PqdTaZ = listGuid;
+                
+                // The remaining-files count is stored in two fields; both start at the same value.
+                mm = remainingFilesCount;
+                slfJ7 = remainingFilesCount;
+                // Takes the collector's counter as it stands when this object is built.
+                ml = mj.azs;
+
+                ppyWz = mj.ppyWz;
+                drDtpZ = mj.drDtpZ;
+                
+                String CAML = mj.clImz;
+
+                mn = new __n0d77f28bb91e25be3b67b950();
+                if (viewInformation != null)
+                {
+                    NR0vx = viewInformation.__n75d6f53eed260574c386292f();                    
+                }                
+
+                StringBuilder fieldRefBuilder = new StringBuilder();
+
+                // Adds one entry per field of drDtpZ, each built as b.ar.uw() + converted name +
+                // b.ar.ux(). The built text is set on the query whatever branch follows.
+                foreach (__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                {
+                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.d6vDpZ()) + b.ar.ux());
+                }
+
+                mn.p2oXJZ(fieldRefBuilder.ToString());
+
+                // The 2007 family adds the b.ar.uy() prefix to anything it builds from the user's
+                // query.
+                if (ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
+                {
+                    // An empty view Guid means no view is used, so only the user's query, or the
+                    // prefix alone, goes in.
+                    if (NR0vx.Equals(Guid.Empty))
+                    {                        
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            mn.iNo03Z(b.ar.uy());
+                        }
+                        else
+                        {
+                            mn.iNo03Z(b.ar.uy() + CAML);
+                        }
+                    }
+                    else
+                    {
+                        // With a view and no user query, the view's own query and the view's
+                        // second setting are taken as they are.
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
+                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            // Both branches that use a view also copy the view setting through
+                            // __nd0dc69db8dcfebf47986b5ae; only the query text differs between
+                            // them.
+                            mn.iNo03Z(b.ar.uy() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+
+                }
+                else
+                {
+                    if (NR0vx.Equals(Guid.Empty))
+                    {
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            // With no view and no user query, the query depends on which of two
+                            // fields the list has. The b.ar.uz() field is checked first, and a
+                            // list with neither field gets an empty query.
+                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            {
+                                mn.iNo03Z(b.ar.vh());
+                            }
+                            else
+                            {
+                                if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                {
+                                    mn.iNo03Z(b.ar.vc());
+                                }
+                                else
+                                {
+                                    mn.iNo03Z(String.Empty);
+                                }
+                            }
+                        }
+                        else
+                        {
+                            mn.iNo03Z(CAML);
+                        }
+                    }
+                    else
+                    {
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            mn.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
+                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            mn.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mn.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+                }
+
+                
+            }
+            #endregion
+
+            #region private method
+            /// <summary>
+            /// Returns the first child of the parsed document's first node, and only when the root
+            /// element's name matches b.ar.uq() ignoring case. Any other root gives null, and so
+            /// does text that fails to parse; a parse failure is logged together with the text that
+            /// failed.
+            /// </summary>
+            private XmlNode GetCAMLQueryNode(String CAMLQueryText)
+            {
+                XmlNode returnNode = null;
+
+                try
+                {
+                    XmlDocument CAMLDocument = new XmlDocument();
+                    // With no resolver, LoadXml does not fetch external DTDs or entities while
+                    // parsing query text.
+                    CAMLDocument.XmlResolver = null;
+
+                    CAMLDocument.LoadXml(CAMLQueryText);
+
+                    if (String.Equals(CAMLDocument.DocumentElement.Name,
+                        b.ar.uq(), StringComparison.InvariantCultureIgnoreCase))
+                    {
+                        XmlNode queryNode = CAMLDocument.FirstChild;
+
+                        if (queryNode != null)
+                        {
+                            returnNode = queryNode.FirstChild;
+                        }
+                    }
+                                        
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                }
+
+                return returnNode;
+            }
+
+            /// <summary>
+            /// Joins the view's filter and the user's query under one new root element named by
+            /// b.ar.uq(), with one b.ar.ur() child. The view's node goes first and the user's node
+            /// second, and that order is kept in the output. If either side fails to parse, or any
+            /// step throws, CAMLQueryText comes back unchanged and the view's filter is dropped
+            /// from the query.
+            /// </summary>
+            private String CAMLMergeClauses(String internalViewQueryText, String CAMLQueryText)
+            {
+                XmlNode internalViewQueryNode = null;
+                XmlNode CAMLQueryNode = null;
+
+                try
+                {
+                    internalViewQueryNode = GetCAMLQueryNode(internalViewQueryText);
+
+                    // The user's query is parsed only when the view query parsed, so a bad view
+                    // query leaves CAMLQueryNode null and the method falls through to the
+                    // unchanged user text.
+                    if (internalViewQueryNode != null)
+                    {
+                        CAMLQueryNode = GetCAMLQueryNode(CAMLQueryText);                        
+                    }
+
+                    if (CAMLQueryNode != null)
+                    {
+                        XmlDocument joinedCAML = new XmlDocument();
+
+                        XmlElement CAMLQueryElement = joinedCAML.CreateElement(b.ar.uq());
+                        XmlElement queryElement = joinedCAML.CreateElement(b.ar.ur());
+
+                        // ImportNode with deep = true copies the whole subtree into joinedCAML;
+                        // nodes owned by another XmlDocument cannot be appended here directly.
+                        XmlNode importedInternalViewQueryNode = joinedCAML.ImportNode(internalViewQueryNode, true);
+                        XmlNode importedCAMLQueryNode = joinedCAML.ImportNode(CAMLQueryNode, true);
+
+                        joinedCAML.AppendChild(CAMLQueryElement);
+                        CAMLQueryElement.AppendChild(queryElement);
+                        queryElement.AppendChild(importedInternalViewQueryNode);
+                        queryElement.AppendChild(importedCAMLQueryNode);
+
+                        return CAMLQueryElement.OuterXml;
+
+                    }
+                    else
+                    {
+                        return CAMLQueryText;
+                    }                        
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                }
+
+                return CAMLQueryText;
+                
+            }
+
+            #endregion
+
+            #region uA5kPZ interface members
+            /// <summary>
+            /// Item collector: asks for items rather than folders only.
+            /// </summary>
+            public Boolean CollectFolderOnly
+            {
+                get { return false; }
+            }
+
+            /// <summary>
+            /// Resets the first-result marker so the next OnCollect starts a new pass.
+            /// </summary>
+            public void OnPrepareCollect()
+            {
+                mk = 0;
+            }
+            
+
+            public String RelativeUrl
+            {
+                get { return mh; }
+            }
+
+            public Guid ViewGuid
+            {
+                get { return NR0vx; }
+            }
+
+            public __n0d77f28bb91e25be3b67b950 ViewQuery
+            {
+                get { return mn; }
+            }
+
+            public RequestResultType CollectResultType
+            {
+                get { return RequestResultType.DataTable; }
+            }
+
+            Guid uA5kPZ.ListGuid
+            {
+                get { return PqdTaZ; }
+            }
+
+            #endregion
+
+            #region dgJFgZ interface members
+            String dgJFgZ.Url
+            {
+                get { return FHnhGZ; }
+            }
+            #endregion
+
+            #region __nf0dd661e32956137fd58a1ea interface members
+            public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
+            {
+                __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
+                Boolean resultsPersisted = true;
+                
+                try
+                {
+                    // Runs once per collect pass, because mk becomes 1 after this block and only
+                    // OnPrepareCollect sets it back to 0. The post-increment stores the old value,
+                    // so mj.azs is 0 when the block ends.
+                    if (mk == 0)
+                    {
+                        mj.azs = 0;
+                        mj.azr = serverResult.__nf39aa3e85a3b7f8f08a00fcd();
+                        mj.azs = mk++;
+                    }
+                    
+                    // When mj.azy is false, ZYKeJ is called on the request manager with the list
+                    // request type, and the result is dropped without being saved.
+                    if (!mj.azy)
+                    {
+                        mj.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
+                        return;
+                    }
+                    // Results for which this flag is true are skipped here; class k returns on the
+                    // opposite value, so it handles only those results.
+                    if (collectResult.__n51b0e44f0f36780eba9f2d55())
+                    {
+                        return;
+                    }
+
+                    String viewFilesPath = Path.Combine(mi, collectResult.Vr9RTZ());
+
+                    __n5b65c8d2f999be42dfda165b persistedViews = null;
+
+                    try
+                    {
+                        persistedViews = drDtpZ.__nb6187859d86067ddf0365e9c(collectResult.yOvfbZ());
+
+                        if (persistedViews != null)
+                        {
+                            mj.jZmJJZ(mi, collectResult.Vr9RTZ(), 1, persistedViews, false, ViewGuid);                            
+                        }
+                        else
+                        {
+                            __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.ve());
+                        }
+                    }
+                    catch (Exception ex)
+                    {
+                        // The error code, message and detail are set on the collector before the
+                        // finally block runs, so mj.it() sees them when it is called.
+                        resultsPersisted = false;                        
+                        mj.bWxRE = -11;
+                        mj.ec = b.ar.vf();
+                        mj.xmw2z = ex.Message;
+
+                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), ex.Message);
+                    }
+                    finally
+                    {
+                        // Disposal comes before mj.it(), and it happens on success and on failure
+                        // alike.
+                        if (persistedViews != null)
+                        {
+                            persistedViews.Dispose();
+                            persistedViews = null;
+                        }
+
+                        if (!resultsPersisted)
+                        {
+                            mj.it();
+                        }                        
+                    }                                                                                 
+                    
+                    // Writes a progress entry every 100 on mj.VQ4KzZ; a count of 0 also matches.
+                    if (mj.VQ4KzZ % 100 == 0)
+                    {
+                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vd(), b.ar.µ() + mj.VQ4KzZ.ToString());
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.vg(), ex.Message);                    
+                }
+                                             
+            }
+
+            public void OnEndCollect(ListItemCollectState listItemState)
+            {
+                
+            }
+
+            
+            public int azz
+            {
+                get { return K9P64Z; }
+            }    
+            #endregion
+        }
+
+        private partial class k : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        {
+            #region Internal constructor
+            internal k(ListExporter collector, string url, string relativeUrl, string webRelativeUrl, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount, String exportlistName)
+            {
+                mr = collector;
+                
+                FHnhGZ = url;
+                mp = relativeUrl;
+                mq = webRelativeUrl;
+                                
+                PqdTaZ = listGuid;
+                
+                mu = remainingFilesCount;
+                slfJ7 = remainingFilesCount;
+                mt = mr.azs;
+                QhSTl = exportlistName;
+
+                ppyWz = mr.ppyWz;
+                drDtpZ = mr.drDtpZ;
+                
+                String CAML = mr.clImz;
+
+                mv = new __n0d77f28bb91e25be3b67b950();
+                if (viewInformation != null)
+                {
+                    // The view object is kept so OnCollect can pass it on to mBsTm.
+                    NR0vx = viewInformation.__n75d6f53eed260574c386292f();
+                    yfvVX = viewInformation;
+                }
+
+                StringBuilder fieldRefBuilder = new StringBuilder();
+
+                foreach (__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                {
+                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.d6vDpZ()) + b.ar.ux());
+                }
+
+                mv.p2oXJZ(fieldRefBuilder.ToString());
+
+                if (ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
+                {
+                    if (NR0vx.Equals(Guid.Empty))
+                    {
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            mv.iNo03Z(b.ar.uy());
+                        }
+                        else
+                        {
+                            mv.iNo03Z(b.ar.ª() + CAML);
+                        }
+                    }
+                    else
+                    {
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
+                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            mv.iNo03Z(b.ar.ª() + CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+
+                }
+                else
+                {
+                    if (NR0vx.Equals(Guid.Empty))
+                    {
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            {
+                                mv.iNo03Z(b.ar.va());
+                            }
+                            else
+                            {
+                                if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                {
+                                    mv.iNo03Z(b.ar.vc());
+                                }
+                                else
+                                {
+                                    mv.iNo03Z(String.Empty);
+                                }
+                            }
+                        }
+                        else
+                        {
+                            mv.iNo03Z(CAML);
+                        }
+                    }
+                    else
+                    {
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            mv.iNo03Z(viewInformation.iNqwMZ().iNqwMZ());
+                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            mv.iNo03Z(CAMLMergeClauses(viewInformation.iNqwMZ().iNqwMZ(), CAML));
+                            mv.__nd0dc69db8dcfebf47986b5ae(viewInformation.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+                }
+                
+            }
+            #endregion
+
+            #region private method
+            private XmlNode GetCAMLQueryNode(String CAMLQueryText)
+            {
+                XmlNode returnNode = null;
+
+                try
+                {
+                    XmlDocument CAMLDocument = new XmlDocument();
+                    CAMLDocument.XmlResolver = null;
+
+                    CAMLDocument.LoadXml(CAMLQueryText);
+
+                    if (String.Equals(CAMLDocument.DocumentElement.Name,
+                        b.ar.uq(), StringComparison.InvariantCultureIgnoreCase))
+                    {
+                        XmlNode queryNode = CAMLDocument.FirstChild;
+
+                        if (queryNode != null)
+                        {
+                            returnNode = queryNode.FirstChild;
+                        }
+                    }
+                                        
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                }
+
+                return returnNode;
+            }
+
+            private String CAMLMergeClauses(String internalViewQueryText, String CAMLQueryText)
+            {
+                XmlNode internalViewQueryNode = null;
+                XmlNode CAMLQueryNode = null;
+
+                try
+                {
+                    internalViewQueryNode = GetCAMLQueryNode(internalViewQueryText);
+
+                    if (internalViewQueryNode != null)
+                    {
+                        CAMLQueryNode = GetCAMLQueryNode(CAMLQueryText);                        
+                    }
+
+                    if (CAMLQueryNode != null)
+                    {
+                        XmlDocument joinedCAML = new XmlDocument();
+
+                        XmlElement CAMLQueryElement = joinedCAML.CreateElement(b.ar.uq());
+                        XmlElement queryElement = joinedCAML.CreateElement(b.ar.ur());
+
+                        XmlNode importedInternalViewQueryNode = joinedCAML.ImportNode(internalViewQueryNode, true);
+                        XmlNode importedCAMLQueryNode = joinedCAML.ImportNode(CAMLQueryNode, true);
+
+                        joinedCAML.AppendChild(CAMLQueryElement);
+                        CAMLQueryElement.AppendChild(queryElement);
+                        queryElement.AppendChild(importedInternalViewQueryNode);
+                        queryElement.AppendChild(importedCAMLQueryNode);
+
+                        return CAMLQueryElement.OuterXml;
+
+                    }
+                    else
+                    {
+                        return CAMLQueryText;
+                    }                        
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                }
+
+                return CAMLQueryText;
+                
+            }
+
+            #endregion
+
+            #region uA5kPZ interface members
+            /// <summary>
+            /// Folder collector: asks for folders only.
+            /// </summary>
+            public Boolean CollectFolderOnly
+            {
+                get { return true; }
+            }
+
+            public void OnPrepareCollect()
+            {
+                ms = 0;
+            }
+
+
+            public String RelativeUrl
+            {
+                get { return mp; }
+            }
+
+            public Guid ViewGuid
+            {
+                get { return NR0vx; }
+            }
+
+            public __n0d77f28bb91e25be3b67b950 ViewQuery
+            {
+                get { return mv; }
+            }
+
+            public RequestResultType CollectResultType
+            {
+                get { return RequestResultType.DataTable; }
+            }
+
+            public Guid ListGuid
+            {
+                get { return PqdTaZ; }
+            }
+            #endregion
+
+            #region dgJFgZ interface members
+            public String Url
+            {
+                get { return FHnhGZ; }
+            }
+            #endregion
+
+            public int baa
+            {
+                get { return K9P64Z; }
+            }
+
+            #region __nf0dd661e32956137fd58a1ea interface members
+            public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
+            {
+                __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
+                Boolean resultsPersisted = true;
+
+                __na01460f4534938b7c36e111a persistedViews = null;
+                try
+                {
+                    // Same once-per-pass reset as in class j, driven by ms.
+                    if (ms == 0)
+                    {
+                        mr.azs = 0;
+                        mr.azr = serverResult.__nf39aa3e85a3b7f8f08a00fcd();
+                        mr.azs = ms++;
+                    }
+
+                    // When mr.azy is false, ZYKeJ is called with the binary request type and the
+                    // result is dropped.
+                    if (!mr.azy)
+                    {
+                        mr.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_BINARY);
+                        return;
+                    }
+                    if (!collectResult.__n51b0e44f0f36780eba9f2d55())
+                    {
+                        return;
+                    }
+
+                    String viewFilesPath = Path.Combine(mq, collectResult.Vr9RTZ());
+
+                    persistedViews = null;
+                    try
+                    {
+                        persistedViews = drDtpZ.Ifpm9(collectResult.yOvfbZ());
+
+                        if (persistedViews != null && persistedViews.__ncaf97de34d89f8a7e0b0c006())
+                        {
+                            // mw is incremented before use, so the first folder message carries 1.
+                            String message = String.Format(b.ar.vi(), QhSTl, ++mw);
+
+                            // A false return counts as one more failure on mr.azs and triggers
+                            // mr.Lrplb().
+                            if (!mr.mBsTm(collectResult.__n8de5f258ea26856270be522a(), mq, mr.fz.FolderOptions.ImportWithFolderStructure, 1, persistedViews, yfvVX,
+                                new i(message)))
+                            {
+                                mr.azs += 1;
+                                mr.Lrplb();
+                            }
+                        }
+                        else
+                        {
+                            // Logged when the folder data is null or its check returns false;
+                            // nothing is exported for it.
+                            __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.aza(), b.ar.azb());
+                        }
+                    }
+                    catch (Exception ex)
+                    {
+                        resultsPersisted = false;
+                        mr.bWxRE = -11;
+                        mr.ec = b.ar.bas();
+                        mr.xmw2z = ex.Message;
+
+                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.aza(), ex.Message);
+                    }
+                    finally
+                    {
+                        // Disposed whether or not the export succeeded, and before mr.it() runs.
+                        if (persistedViews != null)
+                        {
+                            persistedViews.Dispose();
+                            persistedViews = null;
+                        }
+
+                        if (!resultsPersisted)
+                        {
+                            mr.it();
+                        }
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.azc(), ex.Message);
+                }
+            }
+
+            public void OnEndCollect(ListItemCollectState listItemState)
+            {
+
+            }
+            #endregion
+        }
+
+        private partial class l : IIPHnZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        {            
+            #region Internal constructor
+            /// <summary>
+            /// Picks how search hits are handled: with buffering on they become rows in the
+            /// collector's table, otherwise they go straight to processing.
+            /// </summary>
+            internal l(ListExporter collectorObject, String url, TT5nA searchQuery, SearchServiceType searchServiceType)
+            {                
+                mz = collectorObject;
+                FHnhGZ = url;                
+                my = searchQuery;
+                Cpxj9 = searchServiceType;
+
+                if (collectorObject.fz.SearchRuleSettings.EnableSearchBuffering)
+                {
+                    na = new m(collectorObject);
+                }
+                else
+                {
+                    na = new DirectSearchSink(collectorObject);
+                }
+            }
+            #endregion
+
+            #region IIPHnZ Members
+
+            public TT5nA SearchQuery
+            {
+                get { return my; }
+            }
+
+            public SearchServiceType SearchServiceType
+            {
+                get { return Cpxj9; }
+            }
+            #endregion
+
+            #region __nf0dd661e32956137fd58a1ea interface members
+            public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 result)
+            {
+                FIT6qZ collectResult = (FIT6qZ)result;
+
+                
+                try
+                {
+                    // Hits are passed on only while mz.azy is true; otherwise ZYKeJ is called on
+                    // mz.ih's request manager and the hit is dropped.
+                    if (mz.azy)
+                    {
+                        // The argument order must stay title, path, created date, modified date,
+                        // matching DispatchSearchResult.
+                        na.DispatchSearchResult(collectResult.BYp5WZ(), 
+                            collectResult.__n96721c4975aac70a023ed9e8(),
+                            collectResult.__nc946250ae964604b0d3a5acf().ToString(), 
+                            collectResult.evyBUZ().ToString()
+                            );
+                    }
+                    else
+                    {
+                        mz.ih.RequestManager.ZYKeJ(RequestType.__n05ec997538dcba9f72c06f58);
+                        return;
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.ayz(), b.ar.wa(), ex.Message);
+                }                                                                                
+            }
+            
+            public String Url
+            {
+                get { return FHnhGZ; }
+            }
+            #endregion
+        }
+
+        internal partial class m : ISearchResultDispatcher
+        {
+            #region Internal constructor
+            /// <summary>
+            /// Holds the row collection of the collector's table ga; every hit becomes one row
+            /// there.
+            /// </summary>
+            internal m(ListExporter collectorInstance)
+            {
+                IZSXLZ = collectorInstance.ga.Rows;
+            }
+            #endregion
+
+            #region ISearchResultDispatcher Implementation
+
+            public void DispatchSearchResult(String title, String path, String createdDate, String modifiedDate)
+            {
+                // The values are placed by position, so the table's columns must run in this
+                // order.
+                IZSXLZ.Add(new object[] { title, path, createdDate, modifiedDate });
+            }            
+            #endregion
+        }
+
+        internal partial class DirectSearchSink : ISearchResultDispatcher
+        {
+            #region Internal constructor
+            internal DirectSearchSink(ListExporter collectorInstance)
+            {                
+                nb = collectorInstance;
+            }
+            #endregion
+
+            #region ISearchResultDispatcher Implementation
+
+            public void DispatchSearchResult(String title, String path, String createdDate, String modifiedDate)
+            {
+                // The path goes to jg before feycZZ gets the full record; the two calls are made
+                // in this order.
+                nb.jg(path);
+                nb.feycZZ(title, path, createdDate, modifiedDate);
+            }
+            #endregion
+        }
+
+        private partial class n : NXEyb, uA5kPZ, dgJFgZ, __nf0dd661e32956137fd58a1ea, weXdf
+        {
+            #region Internal constructor
+            /// <summary>
+            /// Same query building as class j, but the view object is kept in yfvVX and read from
+            /// there.
+            /// </summary>
+            internal n(ListExporter collector, string url, string relativeUrl, 
+                string viewFilesBasePath, Guid listGuid, __nbe7a1d185e6dabc5b06fcc62 viewInformation, double remainingFilesCount)
+            {
+                ne = collector;
+                
+                FHnhGZ = url;
+                nc = relativeUrl;
+                nd = viewFilesBasePath;
+                                
+                PqdTaZ = listGuid;
+                
+                nh = remainingFilesCount;
+                slfJ7 = remainingFilesCount;
+                ng = ne.azs;
+
+                ppyWz = ne.ppyWz;
+                drDtpZ = ne.drDtpZ;
+                
+                String CAML = ne.clImz;
+
+                ni = new __n0d77f28bb91e25be3b67b950();
+                if (viewInformation != null)
+                {
+                    NR0vx = viewInformation.__n75d6f53eed260574c386292f();
+                    yfvVX = viewInformation;
+                }
+
+                StringBuilder fieldRefBuilder = new StringBuilder();
+
+                foreach (__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                {
+                    fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.d6vDpZ()) + b.ar.ux());
+                }
+
+                ni.p2oXJZ(fieldRefBuilder.ToString());
+
+                if (ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.spVersion2007)
+                {
+                    if (NR0vx.Equals(Guid.Empty))
+                    {                        
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            ni.iNo03Z(b.ar.uy());
+                        }
+                        else
+                        {
+                            ni.iNo03Z(b.ar.uy() + CAML);
+                        }
+                    }
+                    else
+                    {
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            ni.iNo03Z(b.ar.uy() + CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
+                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+
+                }
+                else
+                {
+                    if (NR0vx.Equals(Guid.Empty))
+                    {
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            {
+                                ni.iNo03Z(b.ar.vh());
+                            }
+                            else
+                            {
+                                if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                {
+                                    ni.iNo03Z(b.ar.vc());
+                                }
+                                else
+                                {
+                                    ni.iNo03Z(String.Empty);
+                                }
+                            }
+                        }
+                        else
+                        {
+                            ni.iNo03Z(CAML);
+                        }
+                    }
+                    else
+                    {
+                        if (String.IsNullOrEmpty(CAML))
+                        {
+                            ni.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                        else
+                        {
+                            ni.iNo03Z(CAMLMergeClauses(yfvVX.iNqwMZ().iNqwMZ(), CAML));
+                            ni.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                        }
+                    }
+                }
+                                                                              
+            }
+            #endregion
+
+            #region private method
+            private XmlNode GetCAMLQueryNode(String CAMLQueryText)
+            {
+                XmlNode returnNode = null;
+
+                try
+                {
+                    XmlDocument CAMLDocument = new XmlDocument();
+                    CAMLDocument.XmlResolver = null;
+
+                    CAMLDocument.LoadXml(CAMLQueryText);
+
+                    if (String.Equals(CAMLDocument.DocumentElement.Name,
+                        b.ar.uq(), StringComparison.InvariantCultureIgnoreCase))
+                    {
+                        XmlNode queryNode = CAMLDocument.FirstChild;
+
+                        if (queryNode != null)
+                        {
+                            returnNode = queryNode.FirstChild;
+                        }
+                    }
+                                        
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.uu(), b.ar.uv(), CAMLQueryText, ex.Message);
+                }
+
+                return returnNode;
+            }
+
+            private String CAMLMergeClauses(String internalViewQueryText, String CAMLQueryText)
+            {
+                XmlNode internalViewQueryNode = null;
+                XmlNode CAMLQueryNode = null;
+
+                try
+                {
+                    internalViewQueryNode = GetCAMLQueryNode(internalViewQueryText);
+
+                    if (internalViewQueryNode != null)
+                    {
+                        CAMLQueryNode = GetCAMLQueryNode(CAMLQueryText);                        
+                    }
+
+                    if (CAMLQueryNode != null)
+                    {
+                        XmlDocument joinedCAML = new XmlDocument();
+
+                        XmlElement CAMLQueryElement = joinedCAML.CreateElement(b.ar.uq());
+                        XmlElement queryElement = joinedCAML.CreateElement(b.ar.ur());
+
+                        XmlNode importedInternalViewQueryNode = joinedCAML.ImportNode(internalViewQueryNode, true);
+                        XmlNode importedCAMLQueryNode = joinedCAML.ImportNode(CAMLQueryNode, true);
+
+                        joinedCAML.AppendChild(CAMLQueryElement);
+                        CAMLQueryElement.AppendChild(queryElement);
+                        queryElement.AppendChild(importedInternalViewQueryNode);
+                        queryElement.AppendChild(importedCAMLQueryNode);
+
+                        return CAMLQueryElement.OuterXml;
+
+                    }
+                    else
+                    {
+                        return CAMLQueryText;
+                    }                        
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ut(), ex.Message);
+                }
+
+                return CAMLQueryText;
+                
+            }
+
+            #endregion
+
+            #region uA5kPZ interface members
+            public Boolean CollectFolderOnly
+            {
+                get { return false; }
+            }
+
+            public void OnPrepareCollect()
+            {
+                nf = 0;
+            }
+            
+
+            public String RelativeUrl
+            {
+                get { return nc; }
+            }
+
+            public Guid ViewGuid
+            {
+                get { return NR0vx; }
+            }
+
+            public __n0d77f28bb91e25be3b67b950 ViewQuery
+            {
+                get { return ni; }
+            }
+
+
+            public RequestResultType CollectResultType
+            {
+                get { return RequestResultType.DataTable; }
+            }
+
+            public Guid ListGuid
+            {
+                get { return PqdTaZ; }
+            }
+            #endregion
+
+            #region dgJFgZ interface members
+            public String Url
+            {
+                get { return FHnhGZ; }
+            }
+            #endregion
+
+            #region __nf0dd661e32956137fd58a1ea interface members
+            public void OnCollect(__nac89c6f4c3baaaebcfa10cd7 serverResult)
+            {
+                __nd9172e51a80f0712c934a77b collectResult = (__nd9172e51a80f0712c934a77b)serverResult;
+                Boolean resultsPersisted = true;
+
+                try
+                {
+                    if (nf == 0)
+                    {
+                        ne.azs = 0;
+                        ne.azr = serverResult.__nf39aa3e85a3b7f8f08a00fcd();
+                        ne.azs = nf++;
+                    }
+                    
+                    if (!ne.azy)
+                    {
+                        ne.ppyWz.RequestManager.ZYKeJ(RequestType.NAVISION_GET_LIST);
+                        return;
+                    }
+                    if (collectResult.__n51b0e44f0f36780eba9f2d55())
+                    {
+                        return;
+                    }
+
+                    String viewFilesPath = Path.Combine(nd, collectResult.Vr9RTZ());
+
+                    __n39ffb7a14bf91d51421f087a persistedViews = null;
+
+                    try
+                    {
+                        // Unlike class j, empty data (the check returning false) is logged and not
+                        // exported.
+                        persistedViews = drDtpZ.FFk8VZ(collectResult.yOvfbZ());
+
+                        if (persistedViews != null && persistedViews.__ncaf97de34d89f8a7e0b0c006())
+                        {
+                            ne.jv(nd, collectResult.Vr9RTZ(), 1, persistedViews, ViewGuid);                            
+                        }
+                        else
+                        {
+                            __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.ayx());
+                        }
+                    }
+                    catch (Exception ex)
+                    {
+                        resultsPersisted = false;                        
+                        ne.bWxRE = -11;
+                        ne.ec = b.ar.afn();
+                        ne.xmw2z = ex.Message;
+
+                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), ex.Message);
+                    }
+                    finally
+                    {
+                        if (persistedViews != null)
+                        {
+                            persistedViews.Dispose();
+                            persistedViews = null;
+                        }
+
+                        if (!resultsPersisted)
+                        {
+                            ne.it();
+                        }                        
+                    }                    
+                    
+                    // Writes a progress entry every 100 on ne.VQ4KzZ, including at 0.
+                    if (ne.VQ4KzZ % 100 == 0)
+                    {
+                        __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayw(), b.ar.µ() + ne.VQ4KzZ.ToString());
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.us(), b.ar.ayy(), ex.Message);                    
+                }
+                                             
+            }
+
+            public void OnEndCollect(ListItemCollectState listItemState)
+            {
+                
+            }
+
+            public int bab
+            {
+                get { return K9P64Z; }
+            }
+            #endregion
+        }                
+    }
+}

@@ -1,0 +1,1208 @@
+using System;
+using System.Linq;
+using System.IO;
+using System.Net.Mail;
+using System.Resources;
+using System.Windows.Forms;
+using System.Threading.Tasks;
+using System.Web;
+using System.Security;
+using System.Security.Principal;
+using System.DirectoryServices;
+using System.DirectoryServices.AccountManagement;
+
+
+
+using Pelvera.SPListX;
+using Pelvera.SPListX.Exporting;
+using Pelvera.SPListX.Exporting.Model;
+using Pelvera.SPListX.Exporting.Model.FileOptions;
+using Pelvera.SharePoint.Remoting;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+
+using System.Web.Services.Protocols;
+using System.Security.Cryptography.X509Certificates;
+using Microsoft.SharePoint.Client;
+
+
+using System.Data.Sql;
+using System.Data.SqlClient;
+using System.Runtime.InteropServices;
+
+namespace Pelvera.SPListX.Exporting
+{
+    public partial class ListExporter: u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
+    
+    {
+
+            /// <summary>
+            /// Exports one document, and its versions when the version option asks for them, into
+            /// folderPath. The per-item status fields set here are read by rb and pq when the
+            /// result row is logged. Failures are caught and recorded in those fields rather than
+            /// thrown to the caller.
+            /// </summary>
+            internal void oz(string folderPath, string fileName, double progressStep, object remoteObject, System.Guid jobId, string parentPath)
+            {
+                // Filled from the out argument and then overwritten by the return value of
+                // WriteStream. Only the returned bool decides whether the size is added to jf.
+                bool isWritten = false;
+                // Starts true and is cleared once any version or the latest copy passes the
+                // filters. If it is still true in the final block, the item is logged as skipped
+                // instead of updating the totals.
+                bool isSkipped = true;
+                System.Threading.Tasks.Task<string> permissionTask = null;
+                ac writer = null;
+
+                // Kept so each version's naming subfolder is built from the caller's folder.
+                // Without it, the name folders would nest one inside another on every pass.
+                string originalFolderPath = folderPath;
+
+
+                try
+                {
+
+                    DateTime createdDate;
+                    DateTime modifiedDate;
+                    string packagePath;
+                    string versionKey;
+                    string folderName;
+                    __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a file = null;
+
+                    // Placeholders only. Real dates are taken from each version or from the file
+                    // just before it is written.
+                    createdDate = DateTime.Now;
+                    modifiedDate = DateTime.Now;
+                    packagePath = string.Empty;
+
+                    // Cleared before ox() so nothing from the previous item is carried into this
+                    // one.
+                    ld = string.Empty;
+                    ox();
+
+                    try
+                    {
+
+                        try
+                        {
+
+                            // The caller must pass this document type. Any other object throws
+                            // here, and the outer catch logs it as a failure with code -7.
+                            file = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;   
+
+                            VQ4KzZ++;  
+                            lq++;  
+                              
+                            kr = bg.ayk();
+                            // Whether a physical file is exported decides which label is stored in
+                            // ks for the result row.
+                            ks = hw.FileOptions.ExportPhysicalFile ? bg.ayl() : bg.ayc();
+                            E1WXf = file.__na125081a0ea7a5c88b26f709();
+                            kt = file.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                            ku = System.IO.Path.Combine(folderPath, fileName);
+                            
+                            lf = file.BYp5WZ();
+                            OOkLy = 0;
+                            bWxRE = 0;
+                            xmw2z = "";
+                            lj = "";
+                            kw = "";
+                            kx = "";
+                            lc = bg.aek();
+                            ld = bg.aek();
+                            la = System.DateTime.Now;
+                            kv = "";
+                            lt = ot(file.__naca6d4e37debfe7d592652fd());
+                            
+                            versionKey = "";
+
+                            
+                            // When nu returns false, the item is filtered out. It then goes to the
+                            // else branch below, which counts it in mc and records why.
+                            if (nu(file, folderPath, fileName, 1.0))
+                            {
+
+
+                                if (hw.FileOptions.ExportPhysicalFile)
+                                {
+                                    
+                                    // Folder-structure modes build their own path through Yre5a.
+                                    // Only otherwise does a non-blank hz pattern add a naming
+                                    // subfolder under folderPath.
+                                    if (hw.FolderOptions.ImportTopLevelOnly || hw.FolderOptions.ImportWithFolderStructure)  
+                                        Yre5a(file, folderPath, parentPath, jobId);
+                                    else if (!string.IsNullOrEmpty(hz.Trim()))
+                                    {
+                                        folderName = qEIljZ(file.TqrxlZ(), hz.Trim());
+                                        folderPath += bg.acq() + folderName;
+                                        if (!a.l.dt(folderPath))
+                                            a.l.lDpGfZ(folderPath);
+                                    }
+
+                                    OOkLy = 0;
+                                    lf = file.BYp5WZ();
+
+                                    // Packaging has three modes. A shared document-set archive is
+                                    // used only when the target iy starts with the apd value. A
+                                    // per-file archive uses the adk suffix. Otherwise files are
+                                    // written loose. When packagePath is non-empty, writes go to a
+                                    // staging folder that is zipped after the loop.
+                                    if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableDocumentSetPackaging && iy.StartsWith(bg.apd(), StringComparison.InvariantCultureIgnoreCase))
+                                    {
+                                        writer = new ad(this);
+
+                                        iz = string.Format(bg.aym(), folderPath, gp);
+
+                                        writer.OpenOrCreate(iz);
+
+                                        packagePath = folderPath + bg.axw();
+                                    }
+                                    else if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableFileVersionPackaging)
+                                    {
+                                        writer = new ad(this);
+
+                                        writer.OpenOrCreate(System.IO.Path.Combine(folderPath, fileName + bg.adk()));
+
+                                        packagePath = folderPath + bg.axw();
+                                    }
+                                    else
+                                    {
+                                        writer = new FileExportWriter(this);
+
+                                        writer.OpenOrCreate(System.IO.Path.Combine(folderPath, fileName));
+                                    }
+                                }
+
+                                // Permissions are read on a worker thread while versions download.
+                                // Names ending with the ayn value get no permission lookup.
+                                if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9() && !file.__na125081a0ea7a5c88b26f709().EndsWith(bg.ayn()))
+                                {
+                                    // The result is awaited through .Result only when metadata is
+                                    // written. That call blocks until the lookup ends and rethrows
+                                    // any fault as an AggregateException, which is caught per
+                                    // version.
+                                    permissionTask = System.Threading.Tasks.Task<string>.Factory.StartNew(() =>
+                                                                {
+                                                                    return ekRSi4z();
+                                                                });
+                                }
+                                
+
+                                // Closes any metadata writer left from the previous file, so each
+                                // file gets its own metadata output when per-file metadata is on.
+                                if (hw.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                                {
+                                    A8vZiZ.Close();
+                                    A8vZiZ = null;
+                                }
+
+                                // This version history loop runs for every version type except
+                                // LatestVersion. The current copy is handled separately after it.
+                                if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion)
+                                {
+                                    if (!string.IsNullOrEmpty(hj))
+                                        je = NgjRL();
+
+                                    using (__n9571a7e38acef1757c493517.M6cBz versions = file.__nc5d083ef33fc02f11b0e801c())
+                                    {
+                                        foreach (__n9571a7e38acef1757c493517.__n756cad307ad31af100b55407 version in versions)
+                                        {
+
+                                            try
+                                            {
+
+                                                // The version key is checked before any data is
+                                                // read. When the check fails, the item is marked
+                                                // failed with -7 and the method returns from inside
+                                                // the loop. The per-version finally and the outer
+                                                // finally blocks still run.
+                                                versionKey = wJ3qdZ(file, version.__n75d6f53eed260574c386292f().ToString());
+
+                                                if (__na963f81adc3205f5338c655e.__n50b53c3f47d9ba6326c782b6.__n6dbb310a0f34c2517729254c(versionKey))
+                                                {
+                                                    // Stops the loop as soon as bqj is false, leaving
+                                                    // the versions not yet processed unexported.
+                                                    if (!bqj)
+                                                    {
+                                                        break; 
+                                                    }
+
+                                                    createdDate = version.zer9I().__n0fc594b1c5bd7c30c6eac959(); 
+                                                    modifiedDate = version.zer9I().__nd0fc033fe0615cbd05cb88c8(); 
+
+                                                    // The per-row fields are reset on every version so a
+                                                    // failure on one version is not reported for the
+                                                    // next.
+                                                    bWxRE = 0;
+                                                    xmw2z = "";
+                                                    lj = "";
+                                                    kw = "";
+                                                    kx = "";
+                                                    lc = bg.aek();
+                                                    ld = bg.aek();
+                                                    la = System.DateTime.Now;
+                                                    jg = false;
+
+                                                    // The parentheses put the ql date and version filter
+                                                    // over every listed type, including type 0.
+                                                    if (((int)hw.FileOptions.VersionType == 0 ||
+                                                            hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||    
+                                                              hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
+                                                              hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
+
+                                                          ql(-1, version.__n75d6f53eed260574c386292f(), version.RHahvZ()))
+                                                    {
+                                                        ld = version.__n75d6f53eed260574c386292f().ToString();
+                                                        jc = ot(version.__naca6d4e37debfe7d592652fd());
+                                                        lc = jc.ToString();
+
+                                                        // Counts and sizes are raised only for versions that
+                                                        // pass the filter. Skipped versions leave isSkipped
+                                                        // untouched.
+                                                        ly++;  
+                                                        SYKVk += jc; 
+                                                        jg = true;
+                                                        isSkipped = false;
+
+
+                                                        lt = jc;
+
+
+
+                                                        string versionPath = string.Empty;
+                                                        versionPath = System.IO.Path.Combine(folderPath, fileName);
+
+
+                                                        if (hw.FileOptions.ExportPhysicalFile)
+                                                        {
+                                                            
+                                                            // The naming subfolder is recomputed from each
+                                                            // version's own fields, so different versions can
+                                                            // land in different folders.
+                                                            if (!string.IsNullOrEmpty(hz.Trim()))
+                                                            {
+                                                                string versionFolderName = qEIljZ(version.__n90d944290d5a871ef9c998ce(), hz.Trim());
+                                                                // Rebuilt from originalFolderPath, not appended to
+                                                                // folderPath, so the folders do not compound from
+                                                                // one version to the next.
+                                                                folderPath = originalFolderPath + bg.acq() + versionFolderName;
+                                                                if (!a.l.dt(folderPath))
+                                                                    a.l.lDpGfZ(folderPath);
+                                                            }
+
+                                                            versionPath = writer.PrepareExport(folderPath, file, version, hw.FileOptions.VersionFolderOption);
+
+                                                            // With no package, each version goes to its prepared
+                                                            // path. With a package, every version goes to the
+                                                            // shared staging folder, which is created on demand.
+                                                            if (string.IsNullOrEmpty(packagePath))
+                                                            {
+                                                                isWritten = writer.WriteStream(versionPath, version, out isWritten, createdDate, modifiedDate);
+                                                            }
+                                                            else
+                                                            {
+                                                                if (!a.l.dt(packagePath))
+                                                                   a.l.lDpGfZ(packagePath);
+
+                                                                isWritten = writer.WriteStream(packagePath, version, out isWritten, createdDate, modifiedDate);
+                                                            }
+
+                                                            E0Sjd += (ulong)file.__naca6d4e37debfe7d592652fd();
+                                                            
+                                                            if (isWritten)
+                                                                jf += version.__naca6d4e37debfe7d592652fd();
+                                                        }
+
+
+
+                                                        // Metadata is written per version even when no
+                                                        // physical file is exported. In that case
+                                                        // versionPath stays at folderPath combined with
+                                                        // fileName.
+                                                        if (hw.Metadata.CreateMetadataFile)
+                                                        {
+                                                            if (permissionTask != null)
+                                                                jh = permissionTask.Result;
+
+                                                            jf += pl(version.zer9I().xmaZdZ(), version.zer9I().TqrxlZ(),
+                                                                    version.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(),
+                                                                    versionPath, jobId, false, null);
+                                                        }
+                                                    }
+                                                  }
+                                                else
+                                                { 
+                                                    jg = true;
+                                                    bWxRE = -7;
+                                                    xmw2z = bg.ayo();
+                                                    kx = bg.adh();
+                                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ayp(), bg.ayo());
+                                                    return;
+                                                }
+                                            }
+                                            catch (System.Exception ex)
+                                            {
+                                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ayp(), ex.Message);
+                                            }
+                                            finally
+                                            {
+                                                // Writes one result row per version. The row label
+                                                // joins the file name, the version label and the aya
+                                                // suffix.
+                                                if (jg)
+                                                {
+                                                    rb();
+                                                    pq(file.__na125081a0ea7a5c88b26f709() + bg.җ() + ld + bg.aya(), ku, 1, 1, 0, 0);
+                                                }
+
+                                            }
+                                        }
+                                    }
+                                }
+                                
+
+
+
+                                // Resets the row fields from the version loop before the latest
+                                // copy is processed.
+                                bWxRE = 0;
+                                xmw2z = "";
+                                kw = "";
+                                lj = "";
+                                kx = "";
+                                lc = bg.aek();
+                                ld = bg.aek();
+                                la = System.DateTime.Now;
+                                jg = false;
+
+                                // Reads the version label and size from the item fields. The size
+                                // is converted with Convert.ToInt64, so a non-numeric value throws
+                                // into the catch that records -7.
+                                ld = (string)file.__n90d944290d5a871ef9c998ce()[bg.б()];
+                                jc = ot(System.Convert.ToInt64(file.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
+                                double versionNumber = 0;
+
+                                // If parsing fails, versionNumber stays 0.
+                                double.TryParse(ld.Replace(bg.aki(), ""), out versionNumber);
+
+                                lc = jc.ToString();
+
+                                bool latestHandled = false;
+
+                                // Unlike the history loop, LatestVersion is also accepted here, so
+                                // the current copy is exported in every listed mode that passes
+                                // ql.
+                                if (hw.FileOptions.VersionType == ExportVersionType.LatestVersion ||
+                                    (int)hw.FileOptions.VersionType == 0 || 
+                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||     
+                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
+                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions)
+                                {
+
+                                    // latestHandled is set only when the filter passes. A file
+                                    // that fails it can still be marked skipped below.
+                                    if (ql(-1, file.__nb51a80b70327edd44be69cbd(), file.__nd0fc033fe0615cbd05cb88c8()))
+                                    {
+                                        latestHandled = true;
+
+                                        try
+                                        {
+
+                                            if (bqj)
+                                            {
+                                                SYKVk += jc;
+                                                lt = jc;
+                                                jg = true;
+                                                isSkipped = false;
+
+                                                createdDate = file.__n0fc594b1c5bd7c30c6eac959();
+                                                modifiedDate = file.__nd0fc033fe0615cbd05cb88c8();
+
+                                                string latestPath = string.Empty;
+                                                latestPath = System.IO.Path.Combine(folderPath, file.RpBinZ());
+                                                // A latest-version folder is used only when
+                                                // per-version file naming is off and the folder
+                                                // option is on.
+                                                bool useLatestFolder = !hw.FileOptions.VersionFileOption && hw.FileOptions.CreateLatestVersionFolder;
+
+
+                                                if (hw.FileOptions.ExportPhysicalFile)
+                                                {
+
+                                                    if (!string.IsNullOrEmpty(hz.Trim()))
+                                                    {
+                                                        string latestFolderName = qEIljZ(file.TqrxlZ(), hz.Trim());
+                                                        // Uses the same rule as the version loop: the folder
+                                                        // is rebuilt from the caller's path so it does not
+                                                        // nest.
+                                                        folderPath = originalFolderPath + bg.acq() + latestFolderName;
+                                                        if (!a.l.dt(folderPath))
+                                                            a.l.lDpGfZ(folderPath);
+                                                    }
+
+                                                    latestPath = writer.PrepareExport(folderPath, file, null, useLatestFolder);               
+                                                
+
+                                                    if (string.IsNullOrEmpty(packagePath))
+                                                    {
+                                                        // The raw remote object is passed here rather than a
+                                                        // version. This is the current file content.
+                                                        isWritten = writer.WriteStream(latestPath, remoteObject, out isWritten, createdDate, modifiedDate);
+                                                    }
+                                                    else
+                                                    {
+                                                        if (!a.l.dt(packagePath))
+                                                            a.l.lDpGfZ(packagePath);
+
+                                                        isWritten = writer.WriteStream(packagePath, remoteObject, out isWritten, createdDate, modifiedDate);
+                                                    }
+
+
+                                                    E0Sjd += (ulong)file.__naca6d4e37debfe7d592652fd();
+
+                                                    if (isWritten)
+                                                        jf += file.__naca6d4e37debfe7d592652fd();
+                                                }
+
+
+                                                // The metadata row for the current copy passes true
+                                                // where the version rows pass false. The per-file
+                                                // metadata writer is closed right after, so the next
+                                                // file opens a new one.
+                                                if (hw.Metadata.CreateMetadataFile)
+                                                {
+                                                    if (permissionTask != null)
+                                                        jh = permissionTask.Result;
+
+                                                jf+= pl(file.xmaZdZ(), file.TqrxlZ(),
+                                                            file.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(), latestPath, jobId, true, null);
+
+                                                      if (hw.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                                                      {
+                                                        A8vZiZ.Close();
+                                                        A8vZiZ = null;
+                                                      }
+                                                }
+                                                
+
+                                                // po runs only when the status code is 1 at this
+                                                // point, which depends on what the writers set.
+                                                if (bWxRE == 1)
+                                                {
+                                                    po(file.__na125081a0ea7a5c88b26f709(), la, kb, file.__nb51a80b70327edd44be69cbd().ToString());
+                                                }
+
+
+
+                                                lr++;
+                                                XTG6kZ++;
+
+                                            }
+                                        }
+                                        catch (System.Exception ex)
+                                        {
+                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ayq(), ex.Message);
+                                        }
+                                        
+                                    }
+                                }
+                                
+                                // Logs as filtered a file whose current copy did not pass, but
+                                // only when no reason has been recorded yet and hg contains the
+                                // anz value.
+                                if (!latestHandled && string.IsNullOrEmpty(kx) && hg.Contains(bg.anz()) )
+                                {
+                                    jg = true;
+                                    mc += 1;
+                                    isSkipped = false;
+                                    kx = bg.ape();
+                                }
+                            }
+                            else
+                            {
+                                // Filtered item: counted in mc. A message in hl is reported as
+                                // code -4. Otherwise the ape reason is recorded unless one is
+                                // already set.
+                                jg = true;
+                                mc += 1;
+                                if (!string.IsNullOrEmpty(hl))
+                                {
+                                    isSkipped = false;
+                                    bWxRE = -4;
+                                    kx = bg.ayf();
+                                    xmw2z = hl;
+                                }
+                                else if (string.IsNullOrEmpty(kx))
+                                {
+                                    isSkipped = false;
+                                    kx = bg.ape();
+                                }
+                            }
+
+
+                            // The archive is built once, after all versions and the current copy
+                            // are in the staging folder.
+                            if (!string.IsNullOrEmpty(packagePath))
+                            {
+                                writer.ZipExportedFiles(packagePath);
+                            }
+                        }
+                        catch (System.Exception ex)
+                        {
+                            isWritten = false;
+                            bWxRE = -7;
+                            xmw2z = ex.Message;
+                            kx = bg.adh();
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ayr(), ex.Message);
+                        }
+                    }
+                    finally
+                    {
+                        // Releases the remote file and the writer even on early return or failure.
+                        // The writer may be null when no physical file was exported.
+                        if (file != null)
+                        {
+                            file.Dispose();
+                            file = null;
+                            remoteObject = null;
+                        }
+
+                        if (writer != null)
+                        {
+                            writer.Dispose();
+                        }
+
+
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    isWritten = false;
+                    bWxRE = -7;
+                    xmw2z = ex.Message;
+                    kx = bg.adh();
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ays(), ex.Message);
+                }
+                finally
+                {
+
+                        // Progress always advances by progressStep, whether the item is skipped,
+                        // fails or succeeds, so the bar reaches its end.
+                        bqp += progressStep;
+
+                        // If the item was skipped while the run is still active, a skipped row is
+                        // logged. Otherwise totals are pushed to the shared counters using jf,
+                        // which holds the bytes written plus the metadata sizes.
+                        if (isSkipped && bqj)
+                        {
+                            jg = true;
+                            mc += 1;
+                            kx = bg.ayi();
+                        }
+                        else
+                        {
+                    
+                            __na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.U8RgD(jf);
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, ZLQ3L, jf, 1.0, hw.__n48427b9fcbd9ec5c6fe2d22f());
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nae8954d00b42c4f72eb3491d();
+                        }
+
+                        if (jg)
+                        { 
+                            rb();
+                            pq(E1WXf, ku, 1, 1, 0, 0);
+                        }
+                        Lrplb();
+
+                        // Recorded after each item so the next version read can use it as its
+                        // reference time.
+                        je = System.DateTime.Now;
+
+                }
+
+                // The task is disposed only when it finished. A task still running or faulted is
+                // left for the garbage collector, because disposing an unfinished task throws.
+                if (permissionTask != null && permissionTask.Status == System.Threading.Tasks.TaskStatus.RanToCompletion)
+                {
+                    permissionTask.Dispose();
+                    permissionTask = null;
+                }
+            }
+
+
+
+
+            /// <summary>
+            /// Exports one list item: the metadata rows for its versions, then its attachments,
+            /// then metadata for the current item. isNested suppresses the final result row for
+            /// items logged through a parent.
+            /// </summary>
+            private void jZmJJZ(string folderPath, string fileName, double progressStep, object remoteObject, bool isNested, System.Guid jobId)
+            {
+                // Logging is on by default. Paths that write their own rows turn it off.
+                jg = true;
+
+
+                bool isSkipped = true;
+                // The caller must pass a list item. A wrong type throws before the try block and
+                // is not logged.
+                __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
+                Task<string> permissionTask = null;
+                int attachmentCount = 0;
+
+                try
+                {
+
+                    VQ4KzZ++;  
+                    lq++;  
+
+
+                    // Unlike documents, there is no name check. Permissions start loading at once
+                    // so they run alongside the attachment download.
+                    if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                    {
+                        permissionTask = System.Threading.Tasks.Task<string>.Factory.StartNew(() =>
+                                                                {
+                                                                    return bR7nw1u();
+                                                                });
+                    }
+
+
+
+
+                    ks = bg.apk();
+                    E1WXf = item.__na125081a0ea7a5c88b26f709();
+                    kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                    lf = pj(item);
+
+                    
+                    // Site-level objects are flagged 1 in OOkLy, and everything else 0.
+                    if (item.__ned2b111c61deca5e44c02db2()==RemoteObjectType.WebApplication || item.__ned2b111c61deca5e44c02db2() == RemoteObjectType.Web)
+                    {  
+                        OOkLy = 1;
+                    }
+                    else
+                    {
+                        OOkLy = 0;
+                    }
+
+
+                    bWxRE = 0;
+                    xmw2z = "";
+                    kw = "";
+                    kx = "";
+                    la = System.DateTime.Now;
+                    ld = pi(item);
+                    lc = "";
+                    lj = "";
+                    kv = "";
+                    jf = 0;
+
+                    // A list item subfolder is added only when ZLQ3L equals the aex value. In
+                    // other cases ku keeps its earlier value.
+                    if (ZLQ3L == bg.aex())
+                    {
+
+                        string subFolder = og(item, RemoteObjectType.ListItem); 
+                        if (!string.IsNullOrEmpty(subFolder))
+                            folderPath = System.IO.Path.Combine(folderPath, subFolder);
+
+                        ku = System.IO.Path.Combine(folderPath, fileName);
+
+                    }
+
+
+                    if (s5Kdi(item, folderPath, fileName, 1.0, isNested))
+                    {
+
+                        // Version metadata is only written when the server version code is 1 or
+                        // above.
+                        if (hw.Metadata.CreateMetadataFile && (int)item.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 1)
+                        {
+                            
+                            // Versions are skipped for LatestVersion and for list template code
+                            // 112, whose history is not walked.
+                            if (hw.FileOptions.VersionType != ExportVersionType.LatestVersion && (int)item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 112)
+                            {
+                            
+                                using (__n9571a7e38acef1757c493517.pFFjOZ versions = item.SLiTX())
+                                {
+                                    foreach (__n9571a7e38acef1757c493517.__nfa028a25f99557938dbefef6 version in versions)
+                                    {
+                                        try
+                                        {   
+                                            if (!bqj)
+                                            {
+                                                break;
+                                            }
+
+                                            ks = bg.axy();
+                                            E1WXf = version.__ne4c57ab5376b93f4b1464415().__na125081a0ea7a5c88b26f709();
+                                            kt = version.__ne4c57ab5376b93f4b1464415().__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                            lf = pj(item);
+                                            OOkLy = 0;
+                                            bWxRE = 0;
+                                            xmw2z = "";
+                                            kw = "";
+                                            kx = "";
+                                            lc = bg.aek();
+                                            ld = bg.aek();
+                                            la = System.DateTime.Now;
+
+
+
+                                            // By C# precedence, && binds before ||. Type 0
+                                            // therefore passes without the ql filter, and only the
+                                            // grouped types are filtered by ql.
+                                            if ((int)hw.FileOptions.VersionType == 0 ||
+                                                    (hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||   
+                                                   hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||    
+                                                   hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
+
+                                                ql(-1, version.__n75d6f53eed260574c386292f(), version.RHahvZ()))
+                                            {
+
+                                                isSkipped = false;
+
+                                            
+                                            ld = version.__n75d6f53eed260574c386292f().ToString();
+
+                                            ly += 1;  
+
+
+                                            // A metadata row is written only when some metadata
+                                            // columns are selected. The path argument is empty
+                                            // because no file exists for a version.
+                                            if ((int)hw.Metadata.ExportMetadataColumns != 0)
+                                            {
+                                                if (permissionTask != null)
+                                                    jh = permissionTask.Result;
+
+                                                jf += pl(version.__ne4c57ab5376b93f4b1464415().xmaZdZ(), version.__n90d944290d5a871ef9c998ce(),
+                                                        version.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(),
+                                                        "", jobId, false, null);
+                                            }
+
+
+
+                                            if (A8vZiZ != null)
+                                                ku = A8vZiZ.FileName;
+                                            else
+                                                ku = hw.Metadata.MetadataFileExportPath;
+                                           
+                                            }
+                                        }
+                                        catch (System.Exception ex)
+                                        {
+                                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.axz(), ex.Message);
+                                        }
+                                        finally
+                                        {
+                                            if (jg)
+                                            {
+                                                rb();
+                                                // Version rows pass zeros for the last four
+                                                // counters, so they are logged without adding file
+                                                // counts.
+                                                pq(E1WXf + bg.җ() + ld + bg.aya(), ku, 0, 0, 0, 0);
+                                            }
+                                        }
+                                    }
+                                }
+                            }
+                            else
+                            {
+
+                                // When no version history is walked, only SP2013 sources write a
+                                // row here.
+                                if ( item.xmaZdZ().KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()==SPVersionFamily.SP2013)
+                                {
+                                   rb();
+                                 pq(E1WXf, ku, 1, 1, 0, 0);   
+                                }
+                            }
+                        }
+                        
+
+                        string exportedPath = folderPath;
+
+
+                        // The same precedence applies: LatestVersion and type 0 bypass ql, and
+                        // only the grouped types must pass it.
+                        if (hw.FileOptions.VersionType ==
+                                ExportVersionType.LatestVersion ||
+                                (int)hw.FileOptions.VersionType == 0 ||
+                                (hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificVersions ||     
+                            hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
+                            hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
+
+                            ql(-1, item.__nb51a80b70327edd44be69cbd(), item.__nd0fc033fe0615cbd05cb88c8())) 
+                        {
+
+                                isSkipped = false;
+
+
+                                if (hw.FileOptions.ExportPhysicalFile)
+                                {
+
+                                // Attachments are exported only when this value is not 1, which is
+                                // the same test the final block uses.
+                                if (drDtpZ.__n44743630dc4ac83e8f128480() != 1)
+                                {
+
+
+                                    ks = bg.ayb();
+
+                                    // When an attachments folder is requested, it is added under
+                                    // folderPath, and the attachment writers then create it.
+                                    if (hw.FolderOptions.CreateFolderForAttachments)
+                                    {
+                                        string attachmentFolder = pd(item);
+                                        folderPath = System.IO.Path.Combine(folderPath, attachmentFolder);
+                                    }
+
+
+                                    if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableAttachmentPackaging)
+                                    {
+                                        exportedPath = L65ZJ(item, folderPath, ref attachmentCount);
+                                    }
+                                    else
+                                    {
+                                        exportedPath = pa(item, folderPath, ref attachmentCount);
+                                    }
+
+
+                                    // The attachment writers log their own rows, so the generic
+                                    // row is suppressed unless the metadata step turns it back on.
+                                    jg = false;
+                                }
+
+                              }
+
+                                lc = "";
+                                ld = pi(item);
+                                E1WXf = item.__na125081a0ea7a5c88b26f709();
+                                kt = item.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                la = System.DateTime.Now;
+                              
+                                if (hw.Metadata.CreateMetadataFile)
+                                {
+                                    ks = bg.ayc();
+
+
+                                    if (permissionTask != null)
+                                        jh = permissionTask.Result;
+
+
+                                    jf += pl(item.xmaZdZ(), item.TqrxlZ(),
+                                            item.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(), exportedPath, jobId, true, item);
+
+                                    if (A8vZiZ != null)
+                                        ku = A8vZiZ.FileName;
+                                    else
+                                        ku = hw.Metadata.MetadataFileExportPath;
+
+
+                                    // When the status equals the aev value, the count of exported
+                                    // attachments is appended, for example "…(3 …)" for three
+                                    // files.
+                                    if (kx.Equals(bg.aev(), StringComparison.InvariantCultureIgnoreCase) && attachmentCount > 0)
+                                    {
+                                        kx = kx + bg.ayd() + attachmentCount + bg.aye();
+                                    }
+
+                                    jg = true;
+                                }
+
+
+                                po(item.__na125081a0ea7a5c88b26f709(), la, kb, item.__nb51a80b70327edd44be69cbd().ToString());
+
+
+                                lr += 1;
+                                XTG6kZ++;
+
+                        }
+
+                    }
+                    else
+                    {
+                        // Filtered item: counted in mc. A message in hl is reported as code -4.
+                        // Otherwise the ayg reason is used when none is set.
+                        isSkipped = false;
+                        mc += 1;
+                        if (!string.IsNullOrEmpty(hl))
+                        {
+                            bWxRE = -4;
+                            kx = bg.ayf();
+                            xmw2z = hl;
+                        }
+                        else if (string.IsNullOrEmpty(kx))
+                        {
+                            kx = bg.ayg();
+                        }
+                    }
+
+
+
+                  }
+                    catch (System.Exception ex)
+                    {
+                        jg = true;
+                        // -700 marks a failure in a list item, as distinct from the -7 used for
+                        // documents.
+                        bWxRE = -700;
+                        xmw2z = ex.Message;
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.act(), bg.ayh(), ex.Message);
+                    }
+                    finally
+                    {
+
+                        bqp += progressStep;
+
+
+
+                    // Nested items never log their own row here. A top-level item with no
+                    // attachments and status 1 keeps its row, and a null kx is turned into an
+                    // empty string.
+                    if (hw.Metadata.CreateMetadataFile && hw.FileOptions.ExportPhysicalFile && drDtpZ.__n44743630dc4ac83e8f128480() != 1)    
+                         {
+
+                            if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && bWxRE == 1)
+                            {
+                             
+                                if (isNested == false)
+                                    kx = kx ?? "";
+                                else
+                                    jg = false;
+                            }
+
+                            else if (isNested == true)
+                                jg = false;
+                         }
+                         else if (drDtpZ.__n44743630dc4ac83e8f128480() != 0)
+                         {
+
+                                if (isNested == true)
+                                    jg = false;
+                         }
+
+                    // Skipped items are labelled by mode: ayi for metadata exports, ayj for
+                    // file-only exports. Otherwise totals are pushed, with the attachment count as
+                    // the file count.
+                    if (isSkipped && hw.Metadata.CreateMetadataFile)
+                        {
+                                kx = bg.ayi();
+                        }
+                        else if (isSkipped && hw.FileOptions.ExportPhysicalFile)
+                        {
+                                kx = bg.ayj();
+                        }
+                        else
+                        {
+                       
+                            __na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.U8RgD(jf);
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nf02b3a0fc59f4ae3d5e1dd83(gc, ZLQ3L, jf, attachmentCount, hw.__n48427b9fcbd9ec5c6fe2d22f());
+                            __na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nae8954d00b42c4f72eb3491d();
+                    }
+
+
+                        if (jg)
+                        {
+                            // The size is reset so the summary row does not repeat the last
+                            // attachment's size.
+                            lt = 0;
+
+                            rb();
+                            pq(E1WXf, ku, 1, 1, 0, 0);
+                        }
+
+                        Lrplb();
+                        
+
+
+                    // Disposed only after a normal finish, because disposing a running task
+                    // throws.
+                    if (permissionTask != null && permissionTask.Status == System.Threading.Tasks.TaskStatus.RanToCompletion)
+                    {
+                        permissionTask.Dispose();
+                        permissionTask = null;
+                    }
+                }
+
+
+            }
+
+
+
+            /// <summary>
+            /// Packs all attachments of an item into one archive named after the item id with the
+            /// adk suffix. Returns ku from the last written attachment, or an empty string when
+            /// none were written. attachmentCount rises once per written file.
+            /// </summary>
+            private string L65ZJ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, string folderPath, ref int attachmentCount)
+            {
+                string exportedPath = string.Empty;
+                bool isWritten = false;
+                bool alreadyExists = false;
+
+                __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a attachment = null;
+
+                ac writer = null;
+                
+                DateTime createdDate = DateTime.Now;
+                DateTime modifiedDate = DateTime.Now;
+
+                // jf is reset here, so the caller's total for this item counts only these
+                // attachment bytes plus the metadata sizes added later.
+                jf = 0;
+
+
+                try
+                {
+
+
+                    // With no attachments, nothing is packed. The skip reason is logged only when
+                    // metadata is off, because otherwise the metadata row covers the item.
+                    if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count > 0)
+                    {
+                        createdDate = item.__n0fc594b1c5bd7c30c6eac959();
+                        modifiedDate = item.__nd0fc033fe0615cbd05cb88c8();
+
+                        // The OOkLy flag is cleared for list template code 108.
+                        if ((int)item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() == 108)
+                        {
+                            OOkLy = 0;
+
+                        }
+
+
+
+                        if (!a.l.dt(folderPath))
+                            a.l.lDpGfZ(folderPath);
+
+                        if (!string.IsNullOrEmpty(hz.Trim()))
+                        {
+                            string folderName = qEIljZ(item.__n90d944290d5a871ef9c998ce(), hz.Trim());
+                            folderPath = folderPath + bg.acq() + folderName;
+                            if (!a.l.dt(folderPath))
+                                a.l.lDpGfZ(folderPath);
+                        }
+
+                        writer = new ad(this);
+                        writer.OpenOrCreate(System.IO.Path.Combine(folderPath, item.__n75d6f53eed260574c386292f().ToString() + bg.adk()));
+
+
+                        // Attachments are written loose into this staging folder and zipped once
+                        // after the loop.
+                        string stagingPath = folderPath + bg.axw();
+
+
+                        foreach (string attachmentName in item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f())
+                        {
+
+                            try
+                            {
+
+                                attachment = item.__nfc0d25438ea2676ecba47270().QmDoL(attachmentName);
+                                E1WXf = attachment.__na125081a0ea7a5c88b26f709();
+                                jc = ot(System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]));
+                                lc = jc.ToString();
+
+                                SYKVk += jc;
+                                lt = jc;
+                                
+
+
+
+                                writer.PrepareAttachmentExport(folderPath, item, attachment.BYp5WZ());
+
+                                if (!a.l.dt(stagingPath))
+                                    a.l.lDpGfZ(stagingPath);
+
+
+
+                                // alreadyExists reports whether the file was already there.
+                                // Together with isWritten, it picks the counters for the row
+                                // written below.
+                                isWritten = writer.WriteAttachmentStream(stagingPath, attachment, out alreadyExists, createdDate, modifiedDate);
+
+
+
+                        
+                                E0Sjd += (ulong)attachment.__naca6d4e37debfe7d592652fd();
+                                
+
+                                if (isWritten)
+                                {
+                                    if ((int)drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()>1)
+                                    {
+                                        lc = jc.ToString();
+
+                                        SYKVk += jc;
+                                        lt = jc;
+
+                                        E0Sjd += (ulong)jc;                                    
+                                    }
+
+                                    // The written-bytes total uses the stored size field, not the
+                                    // stream length.
+                                    jf += System.Convert.ToInt64(attachment.__n90d944290d5a871ef9c998ce()[bg.Щ()]);
+                                    exportedPath = ku;
+                                    attachmentCount += 1;
+                                }
+
+                            }
+                            catch (System.Exception ex)
+                            {
+                                // A failure on one attachment is logged and the loop moves on to
+                                // the rest.
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.act(), bg.axx(), ex.Message);
+                            }
+                            finally
+                            {
+                                // Each attachment gets its own row. An existing file that was not
+                                // rewritten counts as zero, and any other outcome counts as one
+                                // file in the last two counters.
+                                rb();
+                                if (alreadyExists == true && isWritten == false)
+                                {
+                                    pq(E1WXf, ku, 0, 0, 0, 0);
+                                }
+                                else
+                                {
+                                    pq(E1WXf, ku, 0, 0, 1, 1);
+                                }
+                            }
+                        }
+                        // Zipped even if some attachments failed, so whatever reached the staging
+                        // folder is archived.
+                        writer.ZipExportedFiles(stagingPath);
+                    }
+                    else
+                    {
+
+                        if (hw.Metadata.CreateMetadataFile == false)
+                        {
+                            kx = bg.axv();
+                            rb();
+                            pq(E1WXf, ku, 1, 1, 0, 0);
+                        }
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.act(), bg.axx(), ex.Message);
+                }
+                finally
+                {
+                    // Disposes the archive writer even when the loop throws.
+                    if (writer != null)
+                        writer.Dispose();
+                }
+
+                return exportedPath;
+            }
+
+        }
+    }

@@ -1,0 +1,666 @@
+namespace Pelvera.SPListX.Exporting {
+    using System;
+    using System.Collections.Generic;
+    using System.Linq;
+    using Microsoft.SharePoint.Client;
+    using Pelvera.SPListX;
+    using System.IO;
+    using Pelvera.SPListX.Exporting.Model;
+    using Pelvera.SharePoint.Remoting;
+    using Pelvera.SPListX.Exporting;
+    using System.Windows.Forms;
+    using Pelvera.SharePoint.Remoting.RequestManagement;
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker {
+        /// <summary>
+        /// Rebuilds the chain of parent folders between the list root and the item's folder, so
+        /// that an item exported before its folders still lands in a full local tree. Folder paths
+        /// already written are kept in jq, so each folder is exported at most once per run.
+        /// </summary>
+        private void ExportParentFolders(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a listItem, string folderPath, string relativeUrl, System.Guid listId) {
+            OOkLy = 1;
+            // Runs only when empty top-level folders are not being made up front and the list type
+            // check returns 1. In any other case the folders are expected to come from the normal
+            // folder pass.
+            if (!hw.FolderOptions.CreateTopLevelFolderForEmptyListItems && drDtpZ.__n44743630dc4ac83e8f128480() == 1) {
+                System.Collections.Generic.List<__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> parentFolders = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a>();
+                System.Collections.Generic.Dictionary<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> folderMap = new System.Collections.Generic.Dictionary<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a>();
+                string currentPath = string.Empty;
+                __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a parentFolder, currentFolder;
+                int index;
+                string timestampPath;
+                System.Collections.Generic.List<System.DateTime> timestamps;
+                int remaining, processed;
+                string targetUrl;
+                string[] urlParts;
+                int partIndex;
+                bool folderCreated;
+                string contentTypeName;
+                __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a pendingParent, pendingFolder;
+                int pendingIndex, parentCount, pendingRemaining, pendingProcessed;
+                string pendingTargetUrl;
+                string[] pendingUrlParts;
+                int pendingPartIndex;
+                bool pendingCreated;
+                string pendingContentType;
+                // The first branch runs when the local folder path does not exist yet, and it
+                // rebuilds every ancestor. The else branch runs when the path exists but was not
+                // recorded in jq, and it stops at the first ancestor that is already recorded.
+                if (!a.l.dt(folderPath)) {
+                    // Q5GFkZ is replaced on every call, so it only holds timestamps for the chain
+                    // being built now.
+                    Q5GFkZ = new System.Collections.Generic.Dictionary<string, System.Collections.Generic.List<System.DateTime>>();
+                    parentFolder = listItem.__nd8854e557838932bfe799d76();
+                    currentFolder = parentFolder;
+                    // Walks upward from the item's parent folder until it reaches the folder whose
+                    // URL equals the list root's URL, compared without regard to case.
+                    // parentFolders ends up ordered from the nearest parent outwards, and the root
+                    // is left out.
+                    while (parentFolder != null) {
+                        if (string.Equals(listItem.xmaZdZ().__na125081a0ea7a5c88b26f709(), parentFolder.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                            break;
+                        }
+                        parentFolders.Add(currentFolder);
+                        parentFolder = currentFolder.__nd8854e557838932bfe799d76();
+                        currentFolder = parentFolder;
+                    }
+                    index = 0;
+                    currentPath = folderPath;
+                    // Pairs each local path, trimmed one segment at a time from the end, with the
+                    // folder at the same position in parentFolders. This assumes the local path
+                    // has exactly as many segments below the existing root as there are parent
+                    // folders. If it has more, the index runs past the end of the list and the
+                    // exception is not caught here. A path seen twice would also throw in
+                    // Dictionary.Add.
+                    while (!a.l.dt(currentPath)) {
+                        folderMap.Add(currentPath, parentFolders[index]);
+                        currentPath = currentPath.Substring(0, currentPath.LastIndexOf(bg.acq()));
+                        index++;
+                    }
+                    timestampPath = folderPath;
+                    index = 0;
+                    try {
+                        // The two dates of each ancestor are stored under its local path, in the
+                        // same nearest-first order. The loop stops when the path runs out of
+                        // separators or the folders run out. Any failure here is logged and
+                        // skipped, so it never stops the folder rebuild that follows.
+                        while (timestampPath.Contains(bg.acq())) {
+                            timestamps = new System.Collections.Generic.List<System.DateTime>();
+                            if (index >= parentFolders.Count) {
+                                break;
+                            }
+                            timestamps.Add(parentFolders[index].__n0fc594b1c5bd7c30c6eac959());
+                            timestamps.Add(parentFolders[index].__nd0fc033fe0615cbd05cb88c8());
+                            Q5GFkZ.Add(timestampPath, timestamps);
+                            timestampPath = timestampPath.Substring(0, timestampPath.LastIndexOf(bg.acq()));
+                            index++;
+                        }
+                    } catch (System.Exception timestampError) {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.aqc(), timestampError.Message);
+                    }
+                    remaining = 0;
+                    processed = 0;
+                    // Folders are walked in reverse insertion order, which is the outermost
+                    // ancestor first. This way each parent directory exists before its children
+                    // are created. Enumerable.Reverse is used because Dictionary has no order of
+                    // its own, and this relies on insertion order holding while nothing is
+                    // removed.
+                    foreach (System.Collections.Generic.KeyValuePair<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> entry in System.Linq.Enumerable.Reverse(folderMap)) {
+                        targetUrl = string.Empty;
+                        urlParts = relativeUrl.Split(new char[]{'\\'});
+                        // remaining counts the entries not yet processed, this one included. The
+                        // loop keeps the first (parts - remaining) non-blank segments of
+                        // relativeUrl. Example: with 5 segments and 3 folders, the outermost
+                        // folder gets 2 segments, the next 3, and the innermost 4.
+                        remaining = folderMap.Count - processed;
+                        partIndex = 1;
+                        foreach (string urlPart in urlParts) {
+                            // The check compares against the total split count, empty parts
+                            // included, while only non-blank parts move partIndex forward. Leading
+                            // or doubled backslashes therefore shift how many segments are kept.
+                            if (partIndex == System.Linq.Enumerable.Count(urlParts) - remaining + 1) {
+                                break;
+                            }
+                            if (!string.IsNullOrEmpty(urlPart.Trim())) {
+                                targetUrl = string.Concat(targetUrl, bg.acq(), urlPart);
+                                partIndex++;
+                            }
+                        }
+                        processed++;
+                        try {
+                            folderCreated = false;
+                            contentTypeName = string.Empty;
+                            if (entry.Value.__n1fd7df15d30aa2581820c364() != null) {
+                                contentTypeName = entry.Value.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                            }
+                            // Folders whose content type name starts with the bg.apd() prefix get
+                            // the extra document-set handling: an optional package folder and a
+                            // metadata file. This is done before ExportFolder runs, because MYron
+                            // tells ExportFolder which status text to report.
+                            if (contentTypeName.StartsWith(bg.apd(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                                // The package folder is only made when both packaging switches are
+                                // on and the path is not there yet. MYron stays set until the
+                                // finally block in ExportFolder clears it.
+                                if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableDocumentSetPackaging && !a.l.dt(entry.Key)) {
+                                    a.l.lDpGfZ(entry.Key);
+                                    MYron = true;
+                                }
+                                if (hw.Metadata.CreateMetadataFile) {
+                                    ob(entry.Value, listId, entry.Key);
+                                }
+                            }
+                            // The folder name passed is the last segment of the local path. An
+                            // error while exporting one ancestor is logged, and the loop goes on
+                            // to the next one. When that happens the failed path is not added to
+                            // jq, so a later item can try it again.
+                            ExportFolder(entry.Value, false, true, entry.Key, entry.Key.Substring(entry.Key.LastIndexOf(bg.acq()) + 1), new ListExporter.ah(targetUrl), ref folderCreated);
+                            ExportFolderItem(entry.Value, entry.Key, entry.Value.__na125081a0ea7a5c88b26f709(), listId);
+                            jq.Add(entry.Key);
+                        } catch (System.Exception error) {
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.aqd(), error.Message);
+                        }
+                    }
+                } else if (!jq.Contains(folderPath)) {
+                    pendingParent = listItem.__nd8854e557838932bfe799d76();
+                    pendingFolder = pendingParent;
+                    while (pendingParent != null) {
+                        if (string.Equals(listItem.xmaZdZ().__na125081a0ea7a5c88b26f709(), pendingParent.__na125081a0ea7a5c88b26f709(), System.StringComparison.InvariantCultureIgnoreCase)) {
+                            break;
+                        }
+                        parentFolders.Add(pendingFolder);
+                        pendingParent = pendingFolder.__nd8854e557838932bfe799d76();
+                        pendingFolder = pendingParent;
+                    }
+                    pendingIndex = 0;
+                    parentCount = System.Linq.Enumerable.Count(parentFolders);
+                    currentPath = folderPath;
+                    // Stops at the first ancestor already recorded in jq, or when the parent list
+                    // runs out, so that only the missing tail of the chain is exported.
+                    for (; !jq.Contains(currentPath) && parentCount > pendingIndex; currentPath = currentPath.Substring(0, currentPath.LastIndexOf(bg.acq())), pendingIndex++) {
+                        folderMap.Add(currentPath, parentFolders[pendingIndex]);
+                    }
+                    pendingRemaining = 0;
+                    pendingProcessed = 0;
+                    foreach (System.Collections.Generic.KeyValuePair<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> pendingEntry in System.Linq.Enumerable.Reverse(folderMap)) {
+                        pendingTargetUrl = string.Empty;
+                        pendingUrlParts = relativeUrl.Split(new char[]{'\\'});
+                        pendingRemaining = folderMap.Count - pendingProcessed;
+                        pendingPartIndex = 1;
+                        foreach (string pendingPart in pendingUrlParts) {
+                            if (pendingPartIndex == System.Linq.Enumerable.Count(pendingUrlParts) - pendingRemaining + 1) {
+                                break;
+                            }
+                            if (!string.IsNullOrEmpty(pendingPart.Trim())) {
+                                pendingTargetUrl = string.Concat(pendingTargetUrl, bg.acq(), pendingPart);
+                                pendingPartIndex++;
+                            }
+                        }
+                        pendingProcessed++;
+                        try {
+                            pendingCreated = false;
+                            pendingContentType = string.Empty;
+                            if (pendingEntry.Value.__n1fd7df15d30aa2581820c364() != null) {
+                                pendingContentType = pendingEntry.Value.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                            }
+                            if (pendingContentType.StartsWith(bg.apd(), System.StringComparison.InvariantCultureIgnoreCase) && hw.Metadata.CreateMetadataFile) {
+                                ob(pendingEntry.Value, listId, pendingEntry.Key);
+                            }
+                            ExportFolder(pendingEntry.Value, false, true, pendingEntry.Key, pendingEntry.Key.Substring(pendingEntry.Key.LastIndexOf(bg.acq()) + 1), new ListExporter.ah(pendingTargetUrl), ref pendingCreated);
+                            ExportFolderItem(pendingEntry.Value, pendingEntry.Key, pendingEntry.Value.__na125081a0ea7a5c88b26f709(), listId);
+                            jq.Add(pendingEntry.Key);
+                        } catch (System.Exception pendingError) {
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.aqd(), pendingError.Message);
+                        }
+                    }
+                }
+            }
+        }
+        /// <summary>
+        /// Creates one local folder and reports its status row. If the creation itself fails, the
+        /// method returns false. If it succeeds, the method still returns false in the end, because
+        /// the finally block resets succeeded. The shared counters mb, G5S1RZ, lt and ls are
+        /// reported and then set back to zero for the next folder.
+        /// </summary>
+        private bool ExportFolder(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, bool useItemStatus, bool createFolder, string folderPath, string folderName, ListExporter.ah location, ref bool folderCreated) {
+            bool succeeded = true;
+            try {
+                string errorMessage = string.Empty;
+                bool pendingReport = true;
+                lf = folder.BYp5WZ();
+                if (createFolder && hw.FileOptions.ExportPhysicalFile) {
+                    ld = "";
+                    folderCreated = false;
+                    errorMessage = string.Empty;
+                    pendingReport = true;
+                    // folderCreated starts out as the packaging flag. A document set that was
+                    // already packaged counts as created, even if the folder path exists.
+                    folderCreated = MYron;
+                    try {
+                        try {
+                            // The folder is only created when it is missing and umLokZ allows it.
+                            // Because of this, the counters count only folders made here.
+                            if (!a.l.dt(folderPath) && umLokZ) {
+                                mb++;
+                                lz++;
+                                ma++;
+                                G5S1RZ++;
+                                a.l.lDpGfZ(folderPath, folderName);
+                                folderCreated = true;
+                                pendingReport = true;
+                                po(folder.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
+                                succeeded = true;
+                            }
+                        } catch (System.Exception ex) {
+                            succeeded = false;
+                            errorMessage = ex.Message;
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.apg(), errorMessage);
+                        }
+                    } finally {
+                        // The status text has a set priority. A folder created here picks by item
+                        // status, then package, then plain text. An existing folder path reports
+                        // the bg.apu() status unless empty top-level folders are enabled. Every
+                        // other case falls back to a package status or the plain status.
+                        if (succeeded) {
+                            bWxRE = 1;
+                            // Reset so that a successful run still returns false. Callers in this
+                            // part ignore the return value.
+                            succeeded = false;
+                            if (folderCreated) {
+                                if (useItemStatus) {
+                                    kx = bg.apx();
+                                } else if (MYron) {
+                                    kx = bg.apy();
+                                } else {
+                                    kx = bg.afp();
+                                }
+                                ld = "";
+                                ku = folderPath;
+                            } else if (!a.l.dt(folderPath) && !hw.FolderOptions.CreateTopLevelFolderForEmptyListItems) {
+                                kx = bg.apu();
+                                ku = folderPath;
+                            } else {
+                                if (MYron) {
+                                    kx = bg.apz();
+                                } else {
+                                    kx = bg.apv();
+                                }
+                                ku = folderPath;
+                            }
+                            OOkLy = 1;
+                            // pendingReport is always true at this point, so only folderCreated
+                            // chooses the branch. rb() is run before a created folder's row is
+                            // reported. For an existing folder, rb() runs only if jj is still set.
+                            if (pendingReport && folderCreated) {
+                                pendingReport = false;
+                                rb();
+                                jj = false;
+                                MB3y8Z = location.ug;
+                                ps(folder.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                                mb = 0;
+                                G5S1RZ = 0;
+                                lt = 0d;
+                                ls = 0d;
+                            } else if (pendingReport && !folderCreated) {
+                                if (jj) {
+                                    rb();
+                                    jj = false;
+                                }
+                                pendingReport = false;
+                                MB3y8Z = location.ug;
+                                ps(folder.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                                mb = 0;
+                                G5S1RZ = 0;
+                                lt = 0d;
+                                ls = 0d;
+                            }
+                        }
+                        // The package flag is cleared here whatever happened, so it never carries
+                        // over into the next folder.
+                        MYron = false;
+                    }
+                } else if (!hw.FolderOptions.CreateRootFolder) {
+                    MB3y8Z = location.ug;
+                    kx = bg.aqa();
+                    ps(folder.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                    mb = 0;
+                    G5S1RZ = 0;
+                    lt = 0d;
+                    ls = 0d;
+                }
+            } catch (System.Exception ex) {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.aqb(), ex.Message);
+            }
+            return succeeded;
+        }
+        /// <summary>
+        /// Creates the local folder for the list itself and fills in the status fields for its
+        /// report row. folderPath is changed through ref to include the list folder name, and
+        /// callers go on to build their paths from it. It returns false only if an exception was
+        /// thrown.
+        /// </summary>
+        private bool ExportListRootFolder(bool createFolder, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, ref string folderPath, ListExporter.ah location, ref bool folderCreated) {
+            bool succeeded = false;
+            bool folderRequested = false;
+            System.Guid listId = list != null ? list.__n75d6f53eed260574c386292f() : System.Guid.Empty;
+            string errorMessage = string.Empty;
+            try {
+                try {
+                    // The list folder is only made when the list has items, or when empty
+                    // top-level folders are asked for, and only for a list with a real id.
+                    if (drDtpZ.__nca6afaa0bee23aa7b51b4e07() > 0 || hw.FolderOptions.CreateTopLevelFolderForEmptyListItems) {
+                        if (createFolder && listId != System.Guid.Empty) {
+                            string folderName = x3HNg(list.BYp5WZ());
+                            folderPath = System.IO.Path.Combine(folderPath, folderName);
+                            errorMessage = string.Empty;
+                            kr = bg.aov();
+                            ks = bg.apt();
+                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            E1WXf = string.Concat(drDtpZ.__na125081a0ea7a5c88b26f709(), bg.җ());
+                            ku = folderPath;
+                            lf = list.BYp5WZ();
+                            OOkLy = 1;
+                            bWxRE = 0;
+                            xmw2z = "";
+                            kw = "";
+                            kx = "";
+                            lc = bg.aek();
+                            ld = bg.aek();
+                            // la is the start time for this folder's row. po() uses it later for
+                            // the child folders and items.
+                            la = System.DateTime.Now;
+                            oy();
+                            Lrplb();
+                            // The root row's own counters are increased only after a successful
+                            // creation, in the finally block, so that the root is counted once.
+                            lz++;
+                            if (hw.FileOptions.ExportPhysicalFile) {
+                                folderRequested = true;
+                                if (!a.l.dt(folderPath)) {
+                                    a.l.lDpGfZ(folderPath, folderName);
+                                    folderCreated = true;
+                                } else {
+                                    folderCreated = false;
+                                }
+                            }
+                        }
+                    }
+                    succeeded = true;
+                } catch (System.Exception ex) {
+                    succeeded = false;
+                    errorMessage = ex.Message;
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.apf(), bg.apg(), errorMessage);
+                }
+            } finally {
+                if (succeeded) {
+                    bWxRE = 1;
+                    if (folderCreated) {
+                        kx = bg.afp();
+                        ld = "";
+                        ku = folderPath;
+                    } else if (!a.l.dt(folderPath) && !hw.FolderOptions.CreateTopLevelFolderForEmptyListItems) {
+                        kx = bg.apu();
+                        ku = folderPath;
+                    } else {
+                        kx = bg.apv();
+                        ku = folderPath;
+                    }
+                    if (folderRequested && folderCreated) {
+                        folderRequested = false;
+                        rb();
+                        mb++;
+                        ma++;
+                        G5S1RZ++;
+                        MB3y8Z = location.g1ReX();
+                        ps(drDtpZ.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                        mb = 0;
+                        G5S1RZ = 0;
+                        lt = 0d;
+                        ls = 0d;
+                    } else if (folderRequested && !folderCreated) {
+                        folderRequested = false;
+                        rb();
+                        MB3y8Z = location.g1ReX();
+                        ps(drDtpZ.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                        mb = 0;
+                        G5S1RZ = 0;
+                        lt = 0d;
+                        ls = 0d;
+                    }
+                } else {
+                    // bWxRE of -1 marks a failed row. The error text is merged into xmw2z through
+                    // ou() and does not overwrite it.
+                    bWxRE = -1;
+                    kx = bg.apw();
+                    if (errorMessage != string.Empty) {
+                        xmw2z = ou(errorMessage, xmw2z);
+                    }
+                }
+            }
+            return succeeded;
+        }
+        /// <summary>
+        /// Writes the data for a folder treated as a list item: an item entry, or a metadata file
+        /// with its permissions. It always returns true. Every exception here is swallowed, so a
+        /// single folder never stops the export.
+        /// </summary>
+        private bool ExportFolderItem(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, string folderPath, string folderUrl, System.Guid listId) {
+            bool exportAsItem;
+            System.Threading.Tasks.Task<string> permissionTask;
+            __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 contentType;
+            string itemName;
+            System.Func<string> permissionReader = null;
+            ListExporter.be closure = new ListExporter.be();
+            closure.IKGNs = folder;
+            closure.qZeRRZ = this;
+            exportAsItem = false;
+            permissionTask = null;
+            try {
+                try {
+                    // Nothing runs when the column option is ExportAllUserDefined.
+                    if (hw.Metadata.ExportMetadataColumns != Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined) {
+                        // Permissions are read on a background task so they load while the content
+                        // type is being looked up. The task result is only waited on in the
+                        // metadata branch.
+                        if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9()) {
+                            System.Threading.Tasks.TaskFactory<string> factory = System.Threading.Tasks.Task<string>.Factory;
+                            if (permissionReader == null) {
+                                permissionReader = new System.Func<string>(closure.KZhQ4Z);
+                            }
+                            permissionTask = factory.StartNew(permissionReader);
+                        }
+                        kt = closure.IKGNs.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                        contentType = drDtpZ.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(closure.IKGNs.__na9ab47c819acd40444456dc7());
+                        // For lists of type 0, every folder is exported as an item. For type 1,
+                        // exportAsItem stays false in both outcomes of the inner check.
+                        if (drDtpZ.__n44743630dc4ac83e8f128480() == 1) {
+                            if (contentType != null && !contentType.xRXJGZ.Equals(bg.apr(), System.StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511()) {
+                                exportAsItem = false;
+                            }
+                        } else if (drDtpZ.__n44743630dc4ac83e8f128480() == 0) {
+                            exportAsItem = true;
+                        }
+                        if (umLokZ) {
+                            if (exportAsItem) {
+                                itemName = pj(closure.IKGNs.__n0e1977c003de40bf4804af25());
+                                jZmJJZ(folderPath, itemName, 1d, closure.IKGNs.__n0e1977c003de40bf4804af25(), true, listId);
+                                CZZm0Z(folderUrl);
+                                E1WXf = string.Concat(folderUrl, bg.җ());
+                                OOkLy = 1;
+                                lq = 0;
+                                lr = 0;
+                            } else {
+                                // Waiting on Result blocks until the permission read finishes. A
+                                // fault there ends up in the empty catch.
+                                if (permissionTask != null) {
+                                    jh = permissionTask.Result;
+                                }
+                                if (hw.Metadata.CreateMetadataFile) {
+                                    pl(closure.IKGNs.xmaZdZ(), closure.IKGNs.TqrxlZ(), closure.IKGNs.__n90d944290d5a871ef9c998ce(), closure.IKGNs.__na125081a0ea7a5c88b26f709(), folderPath, listId, true, (__n8831e52a606fea458d2c00e5.__n9d3725be7786878e408922eb)null);
+                                }
+                                po(closure.IKGNs.__na125081a0ea7a5c88b26f709(), la, kb, bg.aps());
+                            }
+                        }
+                    }
+                } catch (System.Exception) {
+                }
+            } finally {
+                // The task is disposed only when it ran to completion. A faulted or still-running
+                // task is left for the finalizer.
+                if (permissionTask != null && permissionTask.Status == System.Threading.Tasks.TaskStatus.RanToCompletion) {
+                    permissionTask.Dispose();
+                    permissionTask = null;
+                }
+            }
+            return true;
+        }
+        /// <summary>
+        /// Sends the item request for one folder, and then the subfolder request. Each request
+        /// reports its own counters through pp(), or through the folder request handler. It returns
+        /// false when content import is turned off or limited to the top level, and true otherwise.
+        /// </summary>
+        private bool ExportListContents(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, bool refreshWhenSkipped, bool exportSubFolders, bool exportItems, string displayName, string folderPath, string folderUrl, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 list, double progressShare, ListExporter.ah location) {
+            if (hw.FolderOptions.DoNotImportAnyContent) {
+                return false;
+            }
+            // Lists not of type 1 use the ae item request with no location. Type-1 lists take the
+            // second branch, which uses the ab request tied to the location.
+            if (!hw.FolderOptions.ImportFolderStructureOnly && bqj && exportItems && drDtpZ.__n44743630dc4ac83e8f128480() != 1 && umLokZ) {
+                ListExporter.ListCollector<ListExporter.ae> itemRequest = null;
+                kr = bg.apj();
+                ks = bg.apk();
+                E1WXf = displayName;
+                ku = folderPath;
+                Lrplb();
+                // A single item rule always means "export if satisfied", and this setting is
+                // written back into the shared options.
+                if (hw.ItemMetadataRules.Count == 1) {
+                    hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
+                }
+                if (hw.ItemRuleSettings.ApplyExportCondition && hw.ItemMetadataRules.Count > 0 && hw.ItemRuleSettings.ExportIfRuleSatisfied) {
+                    wknLd(hw.ItemMetadataRules, hg, false);
+                    // io set means the rules produced no usable filter, so the query filter is
+                    // cleared. hi then shows whether a filter is active.
+                    if (io) {
+                        clImz = string.Empty;
+                    }
+                    hi = !string.IsNullOrEmpty(clImz);
+                } else {
+                    clImz = bg.abj();
+                }
+                // SharePoint 2007 sites ignore the filter unless the list template is 101, so the
+                // request is sent unfiltered.
+                if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                    clImz = string.Empty;
+                    hi = false;
+                }
+                try {
+                    try {
+                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
+                        hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
+                    } catch (System.Exception ex) {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apl(), ex.Message);
+                    }
+                } finally {
+                    // Filter state is cleared after every request so it cannot leak into the next
+                    // folder's query. pp() reports the item counts even if the request failed.
+                    itemRequest = null;
+                    clImz = string.Empty;
+                    lg = false;
+                    hi = false;
+                    pp(folder.__na125081a0ea7a5c88b26f709(), folderPath, lq, lr, lt, ls);
+                    lq = 0;
+                    lr = 0;
+                }
+            } else if (!hw.FolderOptions.ImportFolderStructureOnly && bqj) {
+                if (exportItems && drDtpZ.__n44743630dc4ac83e8f128480() == 1 && umLokZ) {
+                    ListExporter.ListCollector<ListExporter.ab> rootItemRequest = null;
+                    kr = bg.apm();
+                    ks = bg.brf();
+                    E1WXf = displayName;
+                    ku = folderPath;
+                    Lrplb();
+                    if (hw.ItemMetadataRules.Count == 1) {
+                        hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
+                    }
+                    if (hw.ItemRuleSettings.ApplyExportCondition && hw.ItemMetadataRules.Count > 0 && hw.ItemRuleSettings.ExportIfRuleSatisfied) {
+                        wknLd(hw.ItemMetadataRules, hg, false);
+                        if (io) {
+                            clImz = string.Empty;
+                        }
+                        hi = !string.IsNullOrEmpty(clImz);
+                    } else {
+                        clImz = bg.abj();
+                    }
+                    if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                        clImz = string.Empty;
+                        hi = false;
+                    }
+                    try {
+                        try {
+                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                            hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
+                        } catch (System.Web.Services.Protocols.SoapException soapEx) {
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        } catch (System.Exception ex) {
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        }
+                    } finally {
+                        rootItemRequest = null;
+                        clImz = string.Empty;
+                        lg = false;
+                        hi = false;
+                        pp(folder.__na125081a0ea7a5c88b26f709(), folderPath, lq, lr, lt, ls);
+                        lq = 0;
+                        lr = 0;
+                    }
+                }
+            }
+            // With top-level-only import, the items of this folder are still exported but its
+            // subfolders are not.
+            if (hw.FolderOptions.ImportTopLevelOnly) {
+                return false;
+            }
+            if (bqj && umLokZ && exportSubFolders) {
+                ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler> folderRequest = null;
+                kr = bg.apo();
+                ks = bg.app();
+                E1WXf = displayName;
+                ku = folderPath;
+                Lrplb();
+                // This check reads the folder rule count, and what it changes is the folder
+                // setting.
+                if (hw.FolderMetadataRules.Count == 1) {
+                    hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
+                }
+                if (hw.FolderRuleSettings.ApplyExportCondition && hw.FolderMetadataRules.Count > 0 && hw.FolderRuleSettings.ExportIfRuleSatisfied) {
+                    wknLd(hw.FolderMetadataRules, hf, true);
+                    if (io) {
+                        clImz = string.Empty;
+                    }
+                    hh = !string.IsNullOrEmpty(clImz);
+                } else {
+                    clImz = bg.aed();
+                }
+                if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                    clImz = string.Empty;
+                    hh = false;
+                }
+                try {
+                    try {
+                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                        hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
+                    } catch (System.Web.Services.Protocols.SoapException soapEx) {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                    } catch (System.Exception ex) {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                    }
+                } finally {
+                    folderRequest = null;
+                    clImz = string.Empty;
+                }
+            } else if (refreshWhenSkipped) {
+                rb();
+            }
+            return true;
+        }
+    }
+}

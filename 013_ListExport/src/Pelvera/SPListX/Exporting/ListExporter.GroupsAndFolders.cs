@@ -1,0 +1,742 @@
+namespace Pelvera.SPListX.Exporting
+{
+    using System;
+    using System.Collections;
+    using System.Collections.Generic;
+    using System.DirectoryServices.AccountManagement;
+    using System.Linq;
+    using System.Net;
+    using System.Threading.Tasks;
+    using System.Xml;
+    using ADCredentialsInformaitons = Pelvera.SPListX.Exporting.Model.ADCredentialsInformaitons;
+    using Pelvera.SharePoint.Remoting;
+    using Pelvera.SharePoint.Remoting.RequestManagement;
+
+    public partial class ListExporter : g, IMetadataTracker, __na963f81adc3205f5338c655e.C0mct
+    {
+        private void WriteGroupMembers(XmlTextWriter writer, string groupName)
+        {
+            string userName;
+            bool membersWritten;
+            PrincipalContext context;
+            string[] nameParts, addressParts;
+            List<ADCredentialsInformaitons> credentials;
+            NetworkCredential credential;
+            string[] profileParts;
+            GroupPrincipal group;
+            PrincipalSearchResult<Principal> members;
+            IEnumerable<string> memberNames;
+            GroupPrincipal domainGroup;
+            PrincipalSearchResult<Principal> domainMembers;
+            IEnumerable<string> domainMemberNames;
+            string domain = string.Empty;
+
+            userName = string.Empty;
+            membersWritten = false;
+            context = null;
+            try
+            {
+                try
+                {
+                    if (groupName.Contains(b.ar.μ()))
+                    {
+                        nameParts = groupName.Split(new char[] { '\\' });
+                        domain = nameParts[0];
+                    }
+                    else if (groupName.Contains(b.ar.xc()))
+                    {
+                        addressParts = groupName.Split(new char[] { '@' });
+                        domain = addressParts[1];
+                    }
+                    else
+                    {
+                        domain = groupName;
+                    }
+                    if (hc != null)
+                    {
+                        credentials = hc.ActiveDirectoryCredential.Cast<ADCredentialsInformaitons>().Where(information => information.ServerName == domain).ToList<ADCredentialsInformaitons>();
+                        if (credentials.Count > 0)
+                        {
+                            foreach (ADCredentialsInformaitons information in credentials)
+                            {
+                                try
+                                {
+                                    credential = (NetworkCredential)__na963f81adc3205f5338c655e.Qen7jZ.__n09be94e686474b4080022170(information.ProfileName);
+                                    if (information.ProfileName.Contains(b.ar.μ()))
+                                    {
+                                        profileParts = information.ProfileName.Split(new char[] { '\\' });
+                                        userName = profileParts[1];
+                                    }
+                                    else
+                                    {
+                                        userName = information.ProfileName;
+                                    }
+                                    if (!membersWritten)
+                                    {
+                                        if (information.SSLValue)
+                                        {
+                                            context = new PrincipalContext(ContextType.Domain, information.ServerName, (string)null, ContextOptions.SecureSocketLayer, userName, credential.Password);
+                                        }
+                                        else
+                                        {
+                                            context = new PrincipalContext(ContextType.Domain, information.ServerName, userName, credential.Password);
+                                        }
+                                        group = GroupPrincipal.FindByIdentity(context, IdentityType.SamAccountName, groupName);
+                                        if (group != null)
+                                        {
+                                            if (group.GroupScope.HasValue && group.GroupScope.Value == GroupScope.Local)
+                                            {
+                                                continue;
+                                            }
+                                            members = group.GetMembers();
+                                            memberNames = members.Cast<Principal>().Select(memberPrincipal => memberPrincipal.Name);
+                                            membersWritten = true;
+                                            writer.WriteStartElement(b.ar.xd());
+                                            writer.WriteAttributeString(b.ar.xe(), groupName);
+                                            writer.WriteAttributeString(b.ar.xf(), b.ar.xg());
+                                            writer.WriteStartElement(b.ar.xh());
+                                            foreach (string memberName in memberNames)
+                                            {
+                                                writer.WriteElementString(b.ar.xi(), memberName);
+                                            }
+                                            writer.WriteEndElement();
+                                            writer.WriteEndElement();
+                                            break;
+                                        }
+                                        ha.Add(groupName);
+                                    }
+                                }
+                                catch (Exception ex)
+                                {
+                                    membersWritten = false;
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                                }
+                            }
+                        }
+                        else
+                        {
+                            try
+                            {
+                                using (context = new PrincipalContext(ContextType.Domain))
+                                {
+                                    domainGroup = GroupPrincipal.FindByIdentity(context, IdentityType.SamAccountName, groupName);
+                                    if (domainGroup != null)
+                                    {
+                                        if (!domainGroup.GroupScope.HasValue || domainGroup.GroupScope.Value != GroupScope.Local)
+                                        {
+                                            domainMembers = domainGroup.GetMembers();
+                                            domainMemberNames = domainMembers.Cast<Principal>().Select(memberPrincipal => memberPrincipal.Name);
+                                            membersWritten = true;
+                                            writer.WriteStartElement(b.ar.xd());
+                                            writer.WriteAttributeString(b.ar.xe(), groupName);
+                                            writer.WriteAttributeString(b.ar.xf(), b.ar.xg());
+                                            writer.WriteStartElement(b.ar.xh());
+                                            foreach (string memberName in domainMemberNames)
+                                            {
+                                                writer.WriteElementString(b.ar.xi(), memberName);
+                                            }
+                                            writer.WriteEndElement();
+                                            writer.WriteEndElement();
+                                        }
+                                    }
+                                    else
+                                    {
+                                        ha.Add(groupName);
+                                    }
+                                }
+                            }
+                            catch (Exception ex)
+                            {
+                                ha.Add(groupName);
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                            }
+                        }
+                    }
+                    else
+                    {
+                        ha.Add(groupName);
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.xj(), b.ar.xk(), ex.Message);
+                }
+            }
+            finally
+            {
+                if (context != null)
+                {
+                    context.Dispose();
+                }
+            }
+        }
+
+        private void GetChildCounts(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, ref bool hasItems, ref bool hasSubFolders)
+        {
+            try
+            {
+                hasItems = true;
+                hasSubFolders = true;
+                if (ppyWz != null && ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SP2010 && folder != null && folder.TqrxlZ() != null)
+                {
+                    Hashtable properties = folder.TqrxlZ();
+                    int itemCount = 0;
+                    int folderCount = 0;
+                    if (!int.TryParse(properties[b.ar.wx()].ToString(), out itemCount))
+                    {
+                        itemCount = 0;
+                    }
+                    if (!int.TryParse(properties[b.ar.wy()].ToString(), out folderCount))
+                    {
+                        folderCount = 0;
+                    }
+                    hasSubFolders = folderCount > 0;
+                    hasItems = itemCount > 0;
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.vu(), new object[] { folder.__na125081a0ea7a5c88b26f709(), b.ar.wz(), hasSubFolders, b.ar.xa(), hasItems });
+                    properties = null;
+                }
+            }
+            catch (Exception ex)
+            {
+                hasItems = true;
+                hasSubFolders = true;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.xb(), ex.Message);
+            }
+        }
+
+        private bool ExportFolder(string folderUrl, string destinationPath, bool createSubFolder, double level, object source, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 listItem, ListExporter.i status)
+        {
+            bool success = true;
+            bool folderProcessed = false;
+            string errorMessage = string.Empty;
+            bool folderCreated = false, exportItemFolder = false;
+            Guid itemId = listItem != null ? listItem.__n75d6f53eed260574c386292f() : Guid.Empty;
+            __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = null;
+            DateTime createdDate = DateTime.Now;
+            DateTime modifiedDate = DateTime.Now;
+            string folderName;
+            string targetPath = destinationPath;
+            string sourceUrl = folderUrl;
+            string folderTitle = folderUrl;
+            __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 sourceList = null;
+            bool isList = false;
+            bool hasSubFolders = true;
+            bool hasItems = true;
+            Task<string> permissionTask;
+            bool exportListDirectly;
+            __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 listSettings;
+            string listFileName, itemFolderName;
+            ListExporter.j itemRequest;
+            ListExporter.n alternateItemRequest;
+            ListExporter.k folderRequest;
+            clImz = string.Empty;
+            ew = 0;
+            ev = 0;
+            et = false;
+            MB3y8Z = status.mg;
+            ed = ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede().ToString();
+            try
+            {
+                try
+                {
+                    if (typeof(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a).Equals(source.GetType()))
+                    {
+                        folder = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)source;
+                        createdDate = folder.__n0fc594b1c5bd7c30c6eac959();
+                        modifiedDate = folder.__nd0fc033fe0615cbd05cb88c8();
+                        exportItemFolder = false;
+                        createSubFolder = createSubFolder && (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems);
+                        GetChildCounts(folder, ref hasItems, ref hasSubFolders);
+                    }
+                    else if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(source.GetType()))
+                    {
+                        sourceList = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)source;
+                        folder = sourceList.__n146b601a6eddf6b8feebfbba();
+                        createdDate = DateTime.Now;
+                        modifiedDate = DateTime.Now;
+                        exportItemFolder = fz.Metadata.MetadataType == Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataType.View || (fz.FileOptions.ExportPhysicalFile && !fz.Metadata.CreateMetadataFile && !(fz.ViewOptions.ViewOptionType == Pelvera.SPListX.Exporting.Model.ViewOptions.ExportViewOption.DoNotExportView));
+                        isList = true;
+                        createSubFolder = createSubFolder && (sourceList.__nca6afaa0bee23aa7b51b4e07() > 0 || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems);
+                    }
+                    if (string.IsNullOrEmpty(ib))
+                    {
+                        if (isList)
+                            umLokZ = lo(sourceList);
+                        else
+                            umLokZ = lp(folder, destinationPath, 1d);
+                    }
+                    else
+                        umLokZ = false;
+
+                    folderTitle = folder.__na125081a0ea7a5c88b26f709();
+                    sourceUrl = folderUrl;
+                    if (sourceUrl.EndsWith(b.ar.vp()))
+                        sourceUrl = sourceUrl.Substring(0, sourceUrl.LastIndexOf(b.ar.vp()));
+                    folderName = sourceUrl.Substring(sourceUrl.LastIndexOf(b.ar.vp()) + 1);
+                    folderName = uUa1CZ(folderName);
+                    targetPath = destinationPath;
+                    if (createSubFolder && folderName.Length > 0)
+                        targetPath = System.IO.Path.Combine(targetPath, folderName);
+
+                    dw = b.ar.vq();
+                    dx = b.ar.vr();
+                    dy = folder.__na125081a0ea7a5c88b26f709();
+                    E1WXf = folderTitle + b.ar.vp();
+                    dz = targetPath;
+                    ek = folder.BYp5WZ();
+                    OOkLy = 1;
+                    bWxRE = 0;
+                    xmw2z = "";
+                    eb = "";
+                    ec = "";
+                    eh = b.ar.Ѕ();
+                    ei = b.ar.Ѕ();
+                    ef = DateTime.Now;
+                    ju();
+                    Lrplb();
+                    permissionTask = null;
+                    try
+                    {
+                        folderProcessed = false;
+                        exportListDirectly = false;
+                        if (fz.FolderOptions.ImportTopLevelOnly || fz.FolderOptions.ImportWithFolderStructure)
+                        {
+                            if (fz.Metadata.ExportMetadataColumns != 0 && !isList)
+                            {
+                                if (fz.PermissionOptions.ExportPermission && fz.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
+                                {
+                                    permissionTask = Task<string>.Factory.StartNew(() => GetItemPermissionsXml(folder));
+                                }
+                                folderProcessed = true;
+                                dy = folder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
+                                listSettings = drDtpZ.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(folder.__na9ab47c819acd40444456dc7());
+                                if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                                {
+                                    if (listSettings != null && !listSettings.xRXJGZ.Equals(b.ar.vs(), StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511())
+                                        exportListDirectly = false;
+                                }
+                                else if (drDtpZ.__n44743630dc4ac83e8f128480() == 0)
+                                    exportListDirectly = true;
+                                if (umLokZ)
+                                {
+                                    if (exportListDirectly)
+                                    {
+                                        listFileName = kg(folder.__n0e1977c003de40bf4804af25());
+                                        jZmJJZ(targetPath, listFileName, 1d, folder.__n0e1977c003de40bf4804af25(), true, itemId);
+                                        CZZm0Z(folderTitle);
+                                        E1WXf = folderTitle + b.ar.vp();
+                                        OOkLy = 1;
+                                        ev = 0;
+                                        ew = 0;
+                                    }
+                                    else
+                                    {
+                                        if (permissionTask != null)
+                                        {
+                                            gv = permissionTask.Result;
+                                        }
+                                        if (fz.Metadata.CreateMetadataFile)
+                                        {
+                                            if (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
+                                                kh(folder.xmaZdZ(), folder.TqrxlZ(), folder.__n90d944290d5a871ef9c998ce(), folder.__na125081a0ea7a5c88b26f709(), targetPath, itemId, true);
+                                        }
+                                        kj(folder.__na125081a0ea7a5c88b26f709(), ef, df);
+                                    }
+                                }
+                            }
+
+                            if (umLokZ && folder.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
+                            {
+                                if (createSubFolder && fz.FileOptions.ExportPhysicalFile)
+                                {
+                                    ei = "";
+                                    folderCreated = false;
+                                    errorMessage = string.Empty;
+                                    folderProcessed = true;
+                                    try
+                                    {
+                                        if (!a.u.pg(targetPath) && umLokZ)
+                                        {
+                                            fg++;
+                                            fe++;
+                                            ff++;
+                                            G5S1RZ++;
+                                            a.u.lDpGfZ(targetPath, folderName);
+                                            folderCreated = true;
+                                            folderProcessed = true;
+                                            kj(folder.__na125081a0ea7a5c88b26f709(), ef, df);
+                                            success = true;
+                                        }
+                                    }
+                                    catch (Exception ex)
+                                    {
+                                        success = false;
+                                        errorMessage = ex.Message;
+                                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
+                                    }
+                                    finally
+                                    {
+                                        if (success)
+                                        {
+                                            bWxRE = 1;
+                                            success = false;
+                                            if (folderCreated)
+                                            {
+                                                ec = b.ar.vv();
+                                                ei = "";
+                                                dz = targetPath;
+                                                if (fz.FileOptions.RetainCreatedDate)
+                                                    a.u.pi(targetPath, createdDate);
+                                                if (fz.FileOptions.RetainModifiedDate)
+                                                    a.u.pj(targetPath, modifiedDate);
+                                            }
+                                            else if (!a.u.pg(targetPath) && !fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
+                                            {
+                                                ec = b.ar.vw();
+                                                dz = targetPath;
+                                            }
+                                            else
+                                            {
+                                                ec = b.ar.vx();
+                                                dz = targetPath;
+                                            }
+                                            if (folderProcessed && folderCreated)
+                                            {
+                                                folderProcessed = false;
+                                                it();
+                                                gx = false;
+                                                MB3y8Z = status.mg;
+                                                kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                                fg = 0;
+                                                G5S1RZ = 0;
+                                                ey = 0d;
+                                                ex = 0d;
+                                            }
+                                            else if (folderProcessed && !folderCreated)
+                                            {
+                                                if (gx)
+                                                {
+                                                    it();
+                                                    gx = false;
+                                                }
+                                                folderProcessed = false;
+                                                MB3y8Z = status.mg;
+                                                kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                                fg = 0;
+                                                G5S1RZ = 0;
+                                                ey = 0d;
+                                                ex = 0d;
+                                            }
+                                        }
+                                    }
+                                }
+                                else if (!fz.FolderOptions.CreateRootFolder)
+                                {
+                                    MB3y8Z = status.mg;
+                                    ec = b.ar.vy();
+                                    kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                    fg = 0;
+                                    G5S1RZ = 0;
+                                    ey = 0d;
+                                    ex = 0d;
+                                }
+                                if (listItem != null && listItem.__n7833a596e91f83b1fc5ecb62() && !exportItemFolder)
+                                {
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vz(), b.ar.wa(), string.Format(b.ar.wb(), listItem.BYp5WZ()));
+                                    return false;
+                                }
+                                try
+                                {
+                                    folderProcessed = false;
+                                    if (drDtpZ.__nca6afaa0bee23aa7b51b4e07() > 0 || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
+                                    {
+                                        if (exportItemFolder && itemId != Guid.Empty)
+                                        {
+                                            itemFolderName = x3HNg(listItem.BYp5WZ());
+                                            targetPath = System.IO.Path.Combine(targetPath, itemFolderName);
+                                            errorMessage = string.Empty;
+                                            dw = b.ar.vq();
+                                            dx = b.ar.wc();
+                                            dy = folder.__na125081a0ea7a5c88b26f709();
+                                            E1WXf = folderTitle + b.ar.vp();
+                                            dz = targetPath;
+                                            ek = listItem.BYp5WZ();
+                                            OOkLy = 1;
+                                            bWxRE = 0;
+                                            xmw2z = "";
+                                            eb = "";
+                                            ec = "";
+                                            eh = b.ar.Ѕ();
+                                            ei = b.ar.Ѕ();
+                                            ef = DateTime.Now;
+                                            ju();
+                                            Lrplb();
+                                            fe++;
+                                            if (fz.FileOptions.ExportPhysicalFile)
+                                            {
+                                                folderProcessed = true;
+                                                if (!a.u.pg(targetPath))
+                                                {
+                                                    a.u.lDpGfZ(targetPath, itemFolderName);
+                                                    folderCreated = true;
+                                                }
+                                                else
+                                                {
+                                                    folderCreated = false;
+                                                }
+                                            }
+                                        }
+                                    }
+                                    success = true;
+                                }
+                                catch (Exception ex)
+                                {
+                                    success = false;
+                                    errorMessage = ex.Message;
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vt(), b.ar.vu(), errorMessage);
+                                }
+                                finally
+                                {
+                                    if (success)
+                                    {
+                                        bWxRE = 1;
+                                        if (folderCreated)
+                                        {
+                                            ec = b.ar.vv();
+                                            ei = "";
+                                            dz = targetPath;
+                                        }
+                                        else if (!a.u.pg(targetPath) && !fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
+                                        {
+                                            ec = b.ar.vw();
+                                            dz = targetPath;
+                                        }
+                                        else
+                                        {
+                                            ec = b.ar.vx();
+                                            dz = targetPath;
+                                        }
+                                        if (folderProcessed && folderCreated)
+                                        {
+                                            folderProcessed = false;
+                                            it();
+                                            fg++;
+                                            ff++;
+                                            G5S1RZ++;
+                                            MB3y8Z = status.g1ReX();
+                                            kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                            fg = 0;
+                                            G5S1RZ = 0;
+                                            ey = 0d;
+                                            ex = 0d;
+                                        }
+                                        else if (folderProcessed && !folderCreated)
+                                        {
+                                            folderProcessed = false;
+                                            it();
+                                            MB3y8Z = status.g1ReX();
+                                            kn(folder.__na125081a0ea7a5c88b26f709(), dz, fg, G5S1RZ, ey, ex);
+                                            fg = 0;
+                                            G5S1RZ = 0;
+                                            ey = 0d;
+                                            ex = 0d;
+                                        }
+                                    }
+                                    else
+                                    {
+                                        bWxRE = -1;
+                                        ec = b.ar.wd();
+                                        if (errorMessage != string.Empty)
+                                        {
+                                            xmw2z = jr(errorMessage, xmw2z);
+                                        }
+                                    }
+                                }
+                            }
+                            else
+                            {
+                                if (!string.IsNullOrEmpty(ib))
+                                {
+                                    folderProcessed = true;
+                                    ec = b.ar.we();
+                                    xmw2z = jr(b.ar.wf(), ib);
+                                    bWxRE = -4;
+                                    eo = b.ar.wg() + folder.xmaZdZ().__na125081a0ea7a5c88b26f709() + b.ar.wh();
+                                    fb = 0;
+                                }
+                                if (string.IsNullOrEmpty(ec))
+                                {
+                                    bWxRE = 0;
+                                    dz = "";
+                                    ec = b.ar.wi();
+                                }
+                            }
+                        }
+                    }
+                    catch (Exception ex)
+                    {
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vt(), b.ar.vu(), ex.Message);
+                    }
+                    finally
+                    {
+                        if (permissionTask != null && permissionTask.Status == TaskStatus.RanToCompletion)
+                        {
+                            permissionTask.Dispose();
+                            permissionTask = null;
+                        }
+                    }
+                    if (!success || fz.FolderOptions.DoNotImportAnyContent)
+                        return false;
+                    if (!fz.FolderOptions.ImportFolderStructureOnly && azy)
+                    {
+                        if (hasItems && drDtpZ.__n44743630dc4ac83e8f128480() != 1 && umLokZ)
+                        {
+                            itemRequest = null;
+                            dw = b.ar.wj();
+                            dx = b.ar.wk();
+                            E1WXf = folderTitle;
+                            dz = targetPath;
+                            Lrplb();
+                            if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
+                            {
+                                wknLd(fz.ItemMetadataRules, hw);
+                                hy = !string.IsNullOrEmpty(clImz);
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog("", b.ar.wl(), clImz);
+                            }
+                            try
+                            {
+                                try
+                                {
+                                    itemRequest = new ListExporter.j(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
+                                    fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, itemRequest, false);
+                                }
+                                catch (Exception ex)
+                                {
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wm(), ex.Message);
+                                }
+                            }
+                            finally
+                            {
+                                itemRequest = null;
+                                clImz = string.Empty;
+                                el = false;
+                                kk(folder.__na125081a0ea7a5c88b26f709(), targetPath, ev, ew, ey, ex);
+                                ev = 0;
+                                ew = 0;
+                            }
+                        }
+                    }
+                    if (!fz.FolderOptions.ImportFolderStructureOnly && azy)
+                    {
+                        if (hasItems && drDtpZ.__n44743630dc4ac83e8f128480() == 1 && umLokZ)
+                        {
+                            alternateItemRequest = null;
+                            dw = b.ar.wn();
+                            dx = b.ar.wo();
+                            E1WXf = folderTitle;
+                            dz = targetPath;
+                            Lrplb();
+                            if (fz.ItemRuleSettings.ApplyExportCondition && fz.ItemMetadataRules.Count > 0 && fz.ItemRuleSettings.ExportIfRuleSatisfied)
+                            {
+                                wknLd(fz.ItemMetadataRules, hw);
+                                hy = !string.IsNullOrEmpty(clImz);
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog("", b.ar.wp(), clImz);
+                            }
+                            try
+                            {
+                                try
+                                {
+                                    alternateItemRequest = new ListExporter.n(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
+                                    fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, alternateItemRequest, false);
+                                }
+                                catch (System.Web.Services.Protocols.SoapException ex)
+                                {
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                }
+                                catch (Exception ex)
+                                {
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                }
+                            }
+                            finally
+                            {
+                                alternateItemRequest = null;
+                                clImz = string.Empty;
+                                el = false;
+                                kk(folder.__na125081a0ea7a5c88b26f709(), targetPath, ev, ew, ey, ex);
+                                ev = 0;
+                                ew = 0;
+                            }
+                        }
+                    }
+
+                    if (fz.FolderOptions.ImportTopLevelOnly)
+                        return false;
+
+                    if (azy && umLokZ && hasSubFolders)
+                    {
+                        folderRequest = null;
+                        dw = b.ar.wr();
+                        dx = b.ar.ws();
+                        E1WXf = folderTitle;
+                        dz = targetPath;
+                        Lrplb();
+                        if (fz.FolderRuleSettings.ApplyExportCondition && fz.FolderMetadataRules.Count > 0 && fz.FolderRuleSettings.ExportIfRuleSatisfied)
+                        {
+                            wknLd(fz.FolderMetadataRules, hv);
+                            hx = !string.IsNullOrEmpty(clImz);
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog("", b.ar.wt(), clImz);
+                        }
+                        try
+                        {
+                            try
+                            {
+                                folderRequest = new ListExporter.k(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
+                                fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportFolders, folderRequest, false);
+                            }
+                            catch (System.Web.Services.Protocols.SoapException ex)
+                            {
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                            }
+                            catch (Exception ex)
+                            {
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                            }
+                        }
+                        finally
+                        {
+                            folderRequest = null;
+                            clImz = string.Empty;
+                        }
+                    }
+                    else if (folderProcessed)
+                    {
+                        it();
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                }
+            }
+            finally
+            {
+                try
+                {
+                    if (folderCreated)
+                    {
+                        if (fz.FileOptions.RetainCreatedDate)
+                            a.u.pi(targetPath, createdDate);
+                        if (fz.FileOptions.RetainModifiedDate)
+                            a.u.pj(targetPath, modifiedDate);
+                    }
+                }
+                catch (Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                }
+            }
+            return true;
+        }
+    }
+}

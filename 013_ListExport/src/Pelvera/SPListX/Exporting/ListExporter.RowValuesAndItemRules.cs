@@ -1,0 +1,1065 @@
+using System;
+using System.Data;
+using System.Xml;
+using System.Web;
+using System.IO;
+using System.Xml.Linq;
+using System.Globalization;
+using System.Collections.Generic;
+
+using Microsoft.SharePoint.Client;
+using System.Security.Principal;
+using System.Security.Cryptography;
+using Pelvera.SPListX.Exporting.Model;
+using Pelvera.SPListX.Exporting.Interfaces;
+using Pelvera.SPListX;
+using static Pelvera.SPListX.Exporting.Model.Constants;
+
+
+
+namespace Pelvera.SPListX.Exporting
+{
+    public partial class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
+    {
+        /// <summary>
+        /// Writes the built-in properties into the pending row, creating the row if needed. It does
+        /// nothing unless hd is set and XDP31 exists.
+        /// </summary>
+        private void nr(System.DateTime created, System.DateTime modified, double size, string name, string author, string extension, string baseName, string editor, string modifiedBy, string createdBy, string baseType, string template, bool isFolder, string siteUrl, double level, string listTitle, string listUrl, string contentType, string versionLabel, string itemId)
+        {
+            System.DateTime createdDay = System.DateTime.MinValue;
+            System.DateTime modifiedDay = System.DateTime.MinValue;
+            if (hd)
+            {
+                try
+                {
+                    if (XDP31 != null)
+                    {
+                        if (qFzLeZ == null)
+                        {
+                            qFzLeZ = XDP31.NewRow();
+                        }
+                        // The Date columns hold the local calendar day as short-date text. The
+                        // columns next to them keep the full timestamp as it was passed in.
+                        createdDay = created.ToLocalTime().Date;
+                        modifiedDay = modified.ToLocalTime().Date;
+                        qFzLeZ[bg.aax()] = createdDay.ToShortDateString();
+                        qFzLeZ[bg.bew()] = created;
+                        qFzLeZ[bg.Й()] = modifiedDay.ToShortDateString();
+                        qFzLeZ[bg.bex()] = modified;
+                        qFzLeZ[bg.Ш()] = size;
+                        // Both name columns are cleared first, and then only one is filled.
+                        // Folders get the name in the bg.bey() column and everything else in
+                        // bg.awl(). This way a rule on one never matches the other kind.
+                        qFzLeZ[bg.awl()] = string.Empty;
+                        qFzLeZ[bg.bey()] = string.Empty;
+                        qFzLeZ[bg.bez()] = siteUrl;
+                        qFzLeZ[bg.bfa()] = level;
+                        if (isFolder)
+                        {
+                            qFzLeZ[bg.bey()] = name;
+                        }
+                        else
+                        {
+                            qFzLeZ[bg.awl()] = name;
+                        }
+                        qFzLeZ[bg.bfb()] = author;
+                        qFzLeZ[bg.avc()] = createdBy;
+                        qFzLeZ[bg.avb()] = modifiedBy;
+                        qFzLeZ[bg.bfc()] = extension;
+                        qFzLeZ[bg.bfd()] = baseName;
+                        qFzLeZ[bg.bfe()] = editor;
+                        qFzLeZ[bg.bff()] = baseType;
+                        qFzLeZ[bg.bfg()] = template;
+                        qFzLeZ[bg.bfh()] = listTitle;
+                        qFzLeZ[bg.bfi()] = listUrl;
+                        qFzLeZ[bg.bfj()] = contentType;
+                        qFzLeZ[bg.bfk()] = versionLabel;
+                        qFzLeZ[bg.а()] = itemId;
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bfl(), ex.Message);
+                }
+            }
+        }
+
+        /// <summary>
+        /// Adds the list item's field values to the pending row, keyed by the column's internal
+        /// name and converted by column type. A failure is logged and stops filling the remaining
+        /// fields.
+        /// </summary>
+        private void ns(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item)
+        {
+            System.DateTime parsedDate = System.DateTime.MinValue;
+            string columnName = string.Empty;
+            string value = string.Empty;
+            if (hd)
+            {
+                try
+                {
+                    if (XDP31 != null)
+                    {
+                        if (qFzLeZ == null)
+                        {
+                            qFzLeZ = XDP31.NewRow();
+                        }
+                        foreach (FieldNameCollection field in hw.FieldNameCollection)
+                        {
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                            {
+                                // A field is matched to a column by display name, ignoring case.
+                                // Columns whose internal name is bg.г() are skipped.
+                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
+                                {
+                                    columnName = column.d6vDpZ();
+                                    // Convert.ToString turns a missing or null field into an empty
+                                    // string, which the branches below store as DBNull.
+                                    value = System.Convert.ToString(item.TqrxlZ()[columnName]);
+                                    if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
+                                    {
+                                        // The text is read as UTC and kept in UTC. Then the offset
+                                        // drDtpZ.b3xyB() in minutes is subtracted before the date
+                                        // is taken. Example: 00:30 UTC with an offset of 60
+                                        // becomes 23:30, so the previous day's date is stored.
+                                        if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
+                                        {
+                                            qFzLeZ[columnName] = parsedDate.AddMinutes(-drDtpZ.b3xyB()).ToShortDateString();
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.alk())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            // double.Parse uses the current culture, so the
+                                            // decimal separator follows the machine's settings.
+                                            // Text it cannot parse throws, and the rest of the
+                                            // fields in this call are skipped.
+                                            qFzLeZ[columnName] = System.Convert.ToDouble(double.Parse(value));
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.avn())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = System.Convert.ToDouble(double.Parse(value));
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.ali())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            // Only the exact value bg.aek() maps to bg.bcq(). Any
+                                            // other non-empty text becomes bg.azu().
+                                            if (value == bg.aek())
+                                            {
+                                                qFzLeZ[columnName] = bg.bcq();
+                                            }
+                                            else
+                                            {
+                                                qFzLeZ[columnName] = bg.azu();
+                                            }
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
+                                    {
+                                        XmlElement element = item.fW64OZ();
+                                        // The attribute is looked up under the prefix bg.beu()
+                                        // plus the column's internal name, HTML-decoded so that
+                                        // escaped characters in that name match the XML attribute.
+                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.d6vDpZ());
+                                        if (element.HasAttribute(attributeName))
+                                        {
+                                            value = element.Attributes[attributeName].Value;
+                                            // Only the text after the first bg.ъ() separator is
+                                            // kept. If there is no separator, IndexOf returns -1
+                                            // and the whole value is kept.
+                                            value = value.Substring(value.IndexOf(bg.ъ()) + 1);
+                                        }
+                                        // If the attribute is missing, value keeps the text read
+                                        // from the field collection above.
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = value;
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aaj() || column.__nb0abfb095c5eae6afe17cf63() == bg.aoc() || column.__nb0abfb095c5eae6afe17cf63() == bg.aod() || column.__nb0abfb095c5eae6afe17cf63() == bg.ª() || column.__nb0abfb095c5eae6afe17cf63() == bg.aob())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            // These column types are all passed through b.f.bn
+                                            // before they are stored.
+                                            qFzLeZ[columnName] = b.f.bn(value);
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (!string.IsNullOrEmpty(value))
+                                    {
+                                        qFzLeZ[columnName] = value;
+                                    }
+                                    else
+                                    {
+                                        qFzLeZ[columnName] = System.DBNull.Value;
+                                    }
+                                }
+                            }
+                        }
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                }
+            }
+        }
+
+        /// <summary>
+        /// Same conversion as for list items, but it reads from the folder and takes lookup values
+        /// from the folder's XML element.
+        /// </summary>
+        private void ns(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder)
+        {
+            System.DateTime parsedDate = System.DateTime.MinValue;
+            string columnName = string.Empty;
+            string value = string.Empty;
+            if (hd)
+            {
+                try
+                {
+                    if (XDP31 != null)
+                    {
+                        if (qFzLeZ == null)
+                        {
+                            qFzLeZ = XDP31.NewRow();
+                        }
+                        foreach (FieldNameCollection field in hw.FieldNameCollection)
+                        {
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                            {
+                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
+                                {
+                                    columnName = column.d6vDpZ();
+                                    value = System.Convert.ToString(folder.TqrxlZ()[columnName]);
+                                    if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
+                                    {
+                                        if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
+                                        {
+                                            qFzLeZ[columnName] = parsedDate.AddMinutes(-drDtpZ.b3xyB()).ToShortDateString();
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.alk())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = System.Convert.ToDouble(double.Parse(value));
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.avn())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = System.Convert.ToDouble(double.Parse(value));
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.ali())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            if (value == bg.aek())
+                                            {
+                                                qFzLeZ[columnName] = bg.bcq();
+                                            }
+                                            else
+                                            {
+                                                qFzLeZ[columnName] = bg.azu();
+                                            }
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
+                                    {
+                                        XmlElement element = folder.__na9167ef792f304e3461429b5();
+                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.d6vDpZ());
+                                        if (element.HasAttribute(attributeName))
+                                        {
+                                            value = element.Attributes[attributeName].Value;
+                                            value = value.Substring(value.IndexOf(bg.ъ()) + 1);
+                                        }
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = value;
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aaj() || column.__nb0abfb095c5eae6afe17cf63() == bg.aoc() || column.__nb0abfb095c5eae6afe17cf63() == bg.aod() || column.__nb0abfb095c5eae6afe17cf63() == bg.ª() || column.__nb0abfb095c5eae6afe17cf63() == bg.aob())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = b.f.bn(value);
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (!string.IsNullOrEmpty(value))
+                                    {
+                                        qFzLeZ[columnName] = value;
+                                    }
+                                    else
+                                    {
+                                        qFzLeZ[columnName] = System.DBNull.Value;
+                                    }
+                                }
+                            }
+                        }
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                }
+            }
+        }
+
+        /// <summary>
+        /// Same conversion as for list items, but it reads from the file and takes lookup values
+        /// from the file's XML element.
+        /// </summary>
+        private void pjszUZ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file)
+        {
+            System.DateTime parsedDate = System.DateTime.MinValue;
+            string columnName = string.Empty;
+            string value = string.Empty;
+            if (hd)
+            {
+                try
+                {
+                    if (XDP31 != null)
+                    {
+                        if (qFzLeZ == null)
+                        {
+                            qFzLeZ = XDP31.NewRow();
+                        }
+
+                        foreach (FieldNameCollection field in hw.FieldNameCollection)
+                        {
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                            {
+                                if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
+                                {
+                                    columnName = column.d6vDpZ();
+                                    value = System.Convert.ToString(file.TqrxlZ()[columnName]);
+                                    if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
+                                    {
+                                        if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
+                                        {
+                                            qFzLeZ[columnName] = parsedDate.AddMinutes(-drDtpZ.b3xyB()).ToShortDateString();
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.alk())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = System.Convert.ToDouble(double.Parse(value));
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.avn())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = System.Convert.ToDouble(double.Parse(value));
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.ali())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            if (value == bg.aek())
+                                            {
+                                                qFzLeZ[columnName] = bg.bcq();
+                                            }
+                                            else
+                                            {
+                                                qFzLeZ[columnName] = bg.azu();
+                                            }
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aoe())
+                                    {
+                                        XmlElement element = file.OLJY9();
+                                        var attributeName = HttpUtility.HtmlDecode(bg.beu() + column.d6vDpZ());
+                                        if (element.HasAttribute(attributeName))
+                                        {
+                                            value = element.Attributes[attributeName].Value;
+                                            value = value.Substring(value.IndexOf(bg.ъ()) + 1);
+                                        }
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = value;
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (column.__nb0abfb095c5eae6afe17cf63() == bg.aaj() || column.__nb0abfb095c5eae6afe17cf63() == bg.aoc() || column.__nb0abfb095c5eae6afe17cf63() == bg.aod() || column.__nb0abfb095c5eae6afe17cf63() == bg.ª() || column.__nb0abfb095c5eae6afe17cf63() == bg.aob())
+                                    {
+                                        if (!string.IsNullOrEmpty(value))
+                                        {
+                                            qFzLeZ[columnName] = b.f.bn(value);
+                                        }
+                                        else
+                                        {
+                                            qFzLeZ[columnName] = System.DBNull.Value;
+                                        }
+                                    }
+                                    else if (!string.IsNullOrEmpty(value))
+                                    {
+                                        qFzLeZ[columnName] = value;
+                                    }
+                                    else
+                                    {
+                                        qFzLeZ[columnName] = System.DBNull.Value;
+                                    }
+                                }
+                            }
+                        }
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bev(), ex.Message);
+                }
+            }
+        }
+
+        /// <summary>
+        /// Runs the metadata filter against the single pending row and reports Satisfied,
+        /// NotSatisfied or ErrorOccurred. It does not throw; failures are logged and returned as
+        /// ErrorOccurred.
+        /// </summary>
+        private MetadataRuleValidationResult nt(out string error, string filter, string alternateFilter)
+        {
+            // If XDP31 is null, nothing is evaluated and the result stays ErrorOccurred with an
+            // empty error text.
+            MetadataRuleValidationResult result = MetadataRuleValidationResult.ErrorOccurred;
+            error = "";
+            if (XDP31 != null)
+            {
+                try
+                {
+                    // Earlier rows are cleared first, so the filter only ever sees the object
+                    // being checked now.
+                    XDP31.Rows.Clear();
+                    if (qFzLeZ != null)
+                    {
+                        // The row was built with XDP31.NewRow() and is not yet part of the table.
+                        // It has to be added here before Select can see it.
+                        XDP31.Rows.Add(qFzLeZ);
+                        qFzLeZ.AcceptChanges();
+                    }
+                    // An empty filter counts as satisfied. Note that a null filter is not equal to
+                    // string.Empty, so it still reaches Select.
+                    if (filter != string.Empty)
+                    {
+                        DataRow[] rows = null;
+                        // When qyHdm is set, alternateFilter is used instead of filter. Callers
+                        // pass the rule's matching alternate (hj, hk) or null.
+                        if (qyHdm)
+                        {
+                            rows = XDP31.Select(alternateFilter);
+                        }
+                        else
+                        {
+                            rows = XDP31.Select(filter);
+                        }
+                        // The table holds at most the one pending row, so exactly one match means
+                        // this object meets the rule. Zero matches, or no row at all, means it
+                        // does not.
+                        if (rows != null && rows.Length == 1)
+                        {
+                            result = MetadataRuleValidationResult.Satisfied;
+                        }
+                        else
+                        {
+                            result = MetadataRuleValidationResult.NotSatisfied;
+                        }
+                    }
+                    else
+                    {
+                        result = MetadataRuleValidationResult.Satisfied;
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    // The message text is returned through error, with the bg.bes() text in front
+                    // of it, so the caller can show it.
+                    result = MetadataRuleValidationResult.ErrorOccurred;
+                    error = bg.bes() + ex.Message;
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bet(), ex.Message, he);
+                }
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Decides whether a list item is exported. When rules are off, there are none, or hi is
+        /// set, the item is exported. When hl is non-empty, no rule is evaluated and the item is
+        /// not exported.
+        /// </summary>
+        public bool nu(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item, string targetPath, string fileName, double fileSize)
+        {
+            bool export = false;
+            MtVniZ(item);
+            // When io is set, hi is cleared so that the item rules are still applied.
+            if (io && hi)
+            {
+                hi = false;
+            }
+            bool isEmptyValue = false;
+            try
+            {
+
+                if (hw.ItemRuleSettings.ApplyExportCondition && hw.ItemMetadataRules.Count > 0 && !hi)
+                {
+                    if (string.IsNullOrEmpty(hl))
+                    {
+                        pXiaR(item);
+                        // Built-in properties go in before the field values, so that a field whose
+                        // internal name matches a built-in column overwrites it.
+                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, AXP7rZ, qnBPAZ, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, item.__nb51a80b70327edd44be69cbd().ToString());
+                        string error = string.Empty;
+                        ns(item);
+                        if (qFzLeZ != null && !String.IsNullOrEmpty(hg))
+                        {
+                            // hg is passed through b.f.bt to get the column to read. isEmptyValue
+                            // is true when the row holds null, DBNull or an empty string there. It
+                            // is worked out before nt runs, while the row is still pending.
+                            isEmptyValue = string.IsNullOrEmpty(System.Convert.ToString(qFzLeZ[b.f.bt(hg)]));
+                        }
+                        var result = nt(out error, hg, hj);
+                        if (result == MetadataRuleValidationResult.Satisfied && hw.ItemRuleSettings.ExportIfRuleSatisfied)
+                        {
+                            // An error from the filter leaves the result as ErrorOccurred. That
+                            // matches neither branch, so the item is skipped rather than exported.
+                            export = true;
+                        }
+                        else if (result == MetadataRuleValidationResult.NotSatisfied && !hw.ItemRuleSettings.ExportIfRuleSatisfied && !isEmptyValue)
+                        {
+                            export = true;
+                        }
+
+                    }
+                }
+                else
+                {
+                    export = true;
+                }
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.ber(), ex.Message);
+            }
+            finally
+            {
+                // The pending row is always discarded, so the next object starts with a fresh row.
+                qFzLeZ = null;
+            }
+            return export;
+        }
+
+        /// <summary>
+        /// Decides whether a file is exported. forceExport skips every rule check.
+        /// </summary>
+        public bool s5Kdi(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file, string targetPath, string fileName, double fileSize, bool forceExport)
+        {
+            bool export = false;
+            ZOFov(file);
+            if (io && hi)
+            {
+                hi = false;
+            }
+            try
+            {
+                if (forceExport)
+                {
+                    export = true;
+                }
+                else if (hw.ItemRuleSettings.ApplyExportCondition && hw.ItemMetadataRules.Count > 0 && !hi)
+                {
+                    if (string.IsNullOrEmpty(hl))
+                    {
+                        pXiaR(file);
+                        string error = string.Empty;
+                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, AXP7rZ, qnBPAZ, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, file.__nb51a80b70327edd44be69cbd().ToString());
+                        pjszUZ(file);
+                        var result = nt(out error, hg, hj);
+                        if (result == MetadataRuleValidationResult.Satisfied && hw.ItemRuleSettings.ExportIfRuleSatisfied)
+                        {
+                            export = true;
+                        }
+                        else if (result == MetadataRuleValidationResult.NotSatisfied && !hw.ItemRuleSettings.ExportIfRuleSatisfied)
+                        {
+                            export = true;
+                        }
+
+                    }
+                }
+                else
+                {
+                    export = true;
+                }
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.beq(), ex.Message);
+            }
+            finally
+            {
+                // The row is only discarded when uGStPZ is set. Otherwise the next object reuses
+                // the row and keeps any values not overwritten.
+                if (uGStPZ != null)
+                {
+                    qFzLeZ = null;
+                }
+            }
+            return export;
+        }
+
+        /// <summary>
+        /// Decides whether a list is exported using the list rules and filter he, with no
+        /// alternate. Lists have no created or modified times, so the current time and a size of 1
+        /// are used.
+        /// </summary>
+        public bool nv(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
+        {
+            bool export = false;
+            ny(list);
+            try
+            {
+
+                if (hw.ListRuleSettings.ApplyExportCondition && hw.MetadataRules.Count > 0)
+                {
+                    pXiaR();
+                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.TsD6oZ().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.TsD6oZ().__n8656618e6938e81df7f94dcc(), list.TsD6oZ().__n8656618e6938e81df7f94dcc(), AXP7rZ, qnBPAZ, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                    var error = string.Empty;
+                    MetadataRuleValidationResult result = nt(out error, he, null);
+                    if (result == MetadataRuleValidationResult.Satisfied && hw.ListRuleSettings.ExportIfRuleSatisfied)
+                    {
+                        export = true;
+                    }
+                    else if (result == MetadataRuleValidationResult.NotSatisfied && !hw.ListRuleSettings.ExportIfRuleSatisfied)
+                    {
+                        export = true;
+                    }
+
+                }
+                else
+                {
+                    export = true;
+                }
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.bep(), ex.Message);
+            }
+            finally
+            {
+                if (list != null)
+                {
+                    list = null;
+                }
+            }
+            return export;
+        }
+
+        /// <summary>
+        /// Decides whether a folder is exported and, for folders whose content type id starts with
+        /// bg.apd(), may prepare the package folder and write its metadata file.
+        /// </summary>
+        public bool nw(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder, string targetFolder, double size, System.Guid listId)
+        {
+            bool export = false;
+            oa(folder);
+            // When io is set, hh is cleared so that the folder rules are still applied.
+            if (io && hh)
+            {
+                hh = false;
+            }
+            try
+            {
+                if (hw.FolderRuleSettings.ApplyExportCondition && hw.FolderMetadataRules.Count > 0 && !hh)
+                {
+                    if (string.IsNullOrEmpty(hl))
+                    {
+                        pXiaR(folder);
+                        var error = string.Empty;
+                        nr(KUZEz, gs, 0, gp, gt, y0wycZ, hc, ha, Lg3ShZ, gu, AXP7rZ, qnBPAZ, true, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                        ns(folder);
+                        MetadataRuleValidationResult result = nt(out error, hf, hk);
+                        if (result == MetadataRuleValidationResult.Satisfied && hw.FolderRuleSettings.ExportIfRuleSatisfied)
+                        {
+                            export = true;
+                        }
+                        else if (result == MetadataRuleValidationResult.NotSatisfied && !hw.FolderRuleSettings.ExportIfRuleSatisfied)
+                        {
+                            export = true;
+                        }
+
+                    }
+                }
+                else
+                {
+                    export = true;
+                }
+                // The content type id is kept from the previous folder when this folder reports
+                // none.
+                if (folder.__n1fd7df15d30aa2581820c364() != null)
+                {
+                    iy = folder.__n1fd7df15d30aa2581820c364().xRXJGZ;
+                }
+                var folderPath = System.IO.Path.Combine(targetFolder, gp);
+                // This block runs whatever the rule decided, so the packaging folder and metadata
+                // file may be created even when export is false.
+                if (iy.StartsWith(bg.apd(), StringComparison.InvariantCultureIgnoreCase))
+                {
+                    if (hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || !hw.FileOptions.ExportPhysicalFile || drDtpZ.__n44743630dc4ac83e8f128480() != 1)
+                    {
+                        // The package folder is only created once. MYron records that it was
+                        // created here.
+                        if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableDocumentSetPackaging && !a.l.dt(folderPath) && hw.FileOptions.ExportPhysicalFile)
+                        {
+                            a.l.lDpGfZ(folderPath);
+                            MYron = true;
+                        }
+                        if (hw.Metadata.CreateMetadataFile)
+                        {
+                            ob(folder, listId, folderPath);
+                        }
+                    }
+                }
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.beo(), ex.Message);
+            }
+            finally
+            {
+                if (uGStPZ != null)
+                {
+                    qFzLeZ = null;
+                }
+            }
+            return export;
+        }
+        /// <summary>
+        /// Turns a relative range into start and end days, using today's local date. Any range not
+        /// handled leaves both at DateTime.MinValue.
+        /// </summary>
+        private void nx(DateRangeEnum range, out System.DateTime rangeStart, out System.DateTime rangeEnd)
+        {
+            System.DayOfWeek weekDay;
+            System.DateTime currentDate;
+            System.DateTime startDate = System.DateTime.MinValue;
+            System.DateTime endDate = System.DateTime.MinValue;
+            if (range == DateRangeEnum.WithinThisWeek)
+            {
+                System.DateTime today = System.DateTime.Today;
+                endDate = today.Date;
+                weekDay = endDate.DayOfWeek;
+                try
+                {
+                    // Weeks start on Sunday. On a Wednesday, the start is three days back, which
+                    // is the Sunday, and the end is today.
+                    switch (weekDay)
+                    {
+                        case System.DayOfWeek.Sunday:
+                            startDate = endDate;
+                            break;
+                        case System.DayOfWeek.Monday:
+                            startDate = endDate.AddDays(-1);
+                            break;
+                        case System.DayOfWeek.Tuesday:
+                            startDate = endDate.AddDays(-2);
+                            break;
+                        case System.DayOfWeek.Wednesday:
+                            startDate = endDate.AddDays(-3);
+                            break;
+                        case System.DayOfWeek.Thursday:
+                            startDate = endDate.AddDays(-4);
+                            break;
+                        case System.DayOfWeek.Friday:
+                            startDate = endDate.AddDays(-5);
+                            break;
+                        case System.DayOfWeek.Saturday:
+                            startDate = endDate.AddDays(-6);
+                            break;
+                        default:
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.beg(), bg.beh());
+                            break;
+                    }
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.beg(), ex.Message);
+                }
+            }
+            else if (range == DateRangeEnum.WithinThisMonth)
+            {
+                try
+                {
+                    endDate = System.DateTime.Today.Date;
+                    // Goes back to the first of the month. On day 15 that means AddDays(-14).
+                    startDate = endDate.AddDays((double)-(endDate.Day - 1));
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bei(), ex.Message);
+                }
+            }
+            else if (range == DateRangeEnum.WithinLastWeek)
+            {
+                System.DateTime todayDate = System.DateTime.Today;
+                currentDate = todayDate.Date;
+                weekDay = currentDate.DayOfWeek;
+                try
+                {
+                    // This gives the last full Sunday to Saturday week. On a Wednesday, the end is
+                    // four days back, which is the Saturday, and the start is six days before
+                    // that.
+                    switch (weekDay)
+                    {
+                        case System.DayOfWeek.Sunday:
+                            endDate = currentDate.AddDays(-1);
+                            break;
+                        case System.DayOfWeek.Monday:
+                            endDate = currentDate.AddDays(-2);
+                            break;
+                        case System.DayOfWeek.Tuesday:
+                            endDate = currentDate.AddDays(-3);
+                            break;
+                        case System.DayOfWeek.Wednesday:
+                            endDate = currentDate.AddDays(-4);
+                            break;
+                        case System.DayOfWeek.Thursday:
+                            endDate = currentDate.AddDays(-5);
+                            break;
+                        case System.DayOfWeek.Friday:
+                            endDate = currentDate.AddDays(-6);
+                            break;
+                        case System.DayOfWeek.Saturday:
+                            endDate = currentDate.AddDays(-7);
+                            break;
+                    }
+                    startDate = endDate.AddDays(-6);
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bej(), ex.Message);
+                }
+            }
+            else if (range == DateRangeEnum.WithinLastMonth)
+            {
+                try
+                {
+                    currentDate = System.DateTime.Today.Date;
+                    // Stepping back by the day number lands on the last day of the previous month.
+                    // Then going back that day's number minus one lands on its first day. On day
+                    // 15 of a month after a 30-day month, this gives day 30 and then day 1.
+                    endDate = currentDate.AddDays((double)-currentDate.Day);
+                    startDate = endDate.AddDays((double)-(endDate.Day - 1));
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bek(), ex.Message);
+                }
+            }
+            else if (range == DateRangeEnum.ChangedOnToday)
+            {
+                try
+                {
+                    // Only the end is set for single-day ranges. The start stays at
+                    // DateTime.MinValue.
+                    endDate = System.DateTime.Today.Date;
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bel(), ex.Message);
+                }
+            }
+            else if (range == DateRangeEnum.ChangedOnYesterday)
+            {
+                try
+                {
+                    endDate = System.DateTime.Today.Date.AddDays(-1);
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bem(), ex.Message);
+                }
+            }
+            else if (range == DateRangeEnum.LastOneWeek)
+            {
+                try
+                {
+                    endDate = System.DateTime.Today.Date;
+                    // Seven days including today.
+                    startDate = endDate.AddDays(-6);
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ben(), ex.Message);
+                }
+            }
+            else if (range == DateRangeEnum.LastTwoWeek)
+            {
+                try
+                {
+                    endDate = System.DateTime.Today.Date;
+                    // Fourteen days including today.
+                    startDate = endDate.AddDays(-13);
+                }
+                catch (System.Exception ex)
+                {
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bri(), ex.Message);
+                }
+            }
+            rangeStart = startDate;
+            rangeEnd = endDate;
+        }
+
+        /// <summary>
+        /// Fills the list-level fields used by nr. The item and version fields are cleared because
+        /// a list has none.
+        /// </summary>
+        private void ny(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
+        {
+            qnBPAZ = string.Empty;
+            AXP7rZ = string.Empty;
+            try
+            {
+                if (list != null)
+                {
+                    qnBPAZ = list.__nc70b9b68fafe49b265fd7b7b().ToString();
+                    AXP7rZ = list.__n44743630dc4ac83e8f128480().ToString();
+                    oAwdGZ = list.TsD6oZ().RelativeUrl;
+                    gy = list.BYp5WZ();
+                    gw = list.TsD6oZ().RelativeUrl;
+                    hOgfZZ = string.Empty;
+                    gx = string.Empty;
+                }
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bee(), bg.bef(), ex.Message);
+            }
+        }
+
+        /// <summary>
+        /// Reads the item's properties into the fields used by nr. The date fields default to now,
+        /// and they are only set from the item when item.__ncaf97de34d89f8a7e0b0c006() is true.
+        /// </summary>
+        private void MtVniZ(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a item)
+        {
+            y0wycZ = string.Empty;
+            WHr13Z = System.DateTime.Now;
+            gr = System.DateTime.Now;
+            BP2AZ = string.Empty;
+            PjDBl = string.Empty;
+            gv = string.Empty;
+            qnBPAZ = string.Empty;
+            AXP7rZ = string.Empty;
+            hb = string.Empty;
+            try
+            {
+                if (item.__ncaf97de34d89f8a7e0b0c006())
+                {
+                    WHr13Z = item.__n0fc594b1c5bd7c30c6eac959();
+                    gr = item.__nd0fc033fe0615cbd05cb88c8();
+                    gq = item.RpBinZ();
+                    // The extension is whatever follows the last dot, and hc is the name before
+                    // it. hc is not cleared above, so a name without a dot keeps the previous hc.
+                    int dotIndex = gq.LastIndexOf('.');
+                    if (dotIndex > -1)
+                    {
+                        y0wycZ = gq.Substring(dotIndex + 1, gq.Length - (dotIndex + 1));
+                        hc = gq.Remove(dotIndex);
+                    }
+                    gv = item.__na9ab47c819acd40444456dc7();
+                    hb = item.__n4c7869d08b6753c8fb8f4e0c();
+                    jc = item.__naca6d4e37debfe7d592652fd();
+                    gy = item.xmaZdZ().BYp5WZ();
+                    qnBPAZ = item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    AXP7rZ = item.xmaZdZ().__n44743630dc4ac83e8f128480().ToString();
+                    hOgfZZ = item.__n35486bd99d56c30be7b46863();
+                    oAwdGZ = item.__nd8854e557838932bfe799d76().RelativeUrl;
+                    BP2AZ = item.wnHs5Z();
+                    PjDBl = item.__nfbb4381c5839b645d20d1643();
+                }
+            }
+            catch (System.Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.bdn(), bg.bed(), ex.Message);
+            }
+        }
+    }
+}

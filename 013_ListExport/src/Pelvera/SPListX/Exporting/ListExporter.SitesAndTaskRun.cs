@@ -1,0 +1,919 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Reflection;
+using System.Windows.Forms;
+using DocumentFormat.OpenXml.Packaging;
+using Pelvera.SharePoint.Remoting.RequestManagement;
+using Pelvera.SharePoint.Remoting.UI;
+using Pelvera.SPListX;
+using Pelvera.SPListX.Automation;
+using Pelvera.SPListX.Exporting;
+using Pelvera.SPListX.Exporting.Controls;
+using Pelvera.SPListX.Exporting.Model;
+using Pelvera.SPListX.Logging;
+using Pelvera.Windows.Application;
+using System.Security;
+using System.Runtime.CompilerServices;
+using System.Collections.Concurrent;
+
+namespace Pelvera.SPListX.Exporting
+{
+    public class ListExporter : u, __na963f81adc3205f5338c655e.C0mct, IMetadataTracker
+    {
+        /// <summary>
+        /// Exports each site into exportPath. It returns Break as soon as one site stops on
+        /// cancellation or the evaluation limit, and None otherwise. An exception on one site is
+        /// logged and the loop continues with the next site.
+        /// </summary>
+        private ListExporter.ProcessState ProcessSites(__n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193 sites, string exportPath, ref string sourcePath, ref string currentUrl, string contentType)
+        {
+            string sitePath = string.Empty;
+            try
+            {
+                rl();
+                __n9571a7e38acef1757c493517.WebListCollection webs;
+                webs = null;
+                if (hw.ListRuleSettings.ApplyExportCondition == true)
+                {
+                    // An empty condition string falls back to the full site set, the same as
+                    // having no condition.
+                    string exportCondition = b.g.cf(hw.MetadataRules, hw.ListRuleSettings.ExportIfRuleSatisfied);
+                    if (!string.IsNullOrEmpty(exportCondition))
+                        webs = sites.__n8a6a254d3c7a65a15dbc8b2c(exportCondition);
+                    else
+                        webs = sites.Fi3xsZ();
+                }
+                else webs = sites.Fi3xsZ();
+                // When the condition selects no sites, nothing is exported and None is returned.
+                if (webs.Count > 0)
+                {
+                    ia = exportPath;
+                    foreach (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo in webs)
+                    {
+                        try
+                        {
+                            sitePath = rk(contentType);
+                            drDtpZ = listInfo;
+                            if (drDtpZ != null)
+                            {
+                                lYCbiZ = string.Empty;
+                                li = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
+                                M4gJ8 = new List<string>();
+                                // Runs only when metadata rules exist but the matching filter
+                                // query string is still empty.
+                                if ((hw.ItemRuleSettings.ItemFilterQuery == string.Empty && hw.ItemMetadataRules.Count > 0)
+                                    || (hw.FolderRuleSettings.FolderFilterQuery == string.Empty && hw.FolderMetadataRules.Count > 0))
+                                {
+                                    // Once an entry whose type value is 101 is seen, the flag is
+                                    // set, and later entries skip of() entirely.
+                                    if (hw.appendCustomCamlQuery == false && listInfo.__nc70b9b68fafe49b265fd7b7b() == 101)
+                                    {
+                                        of();
+                                        hw.appendCustomCamlQuery = true;
+                                    }
+                                    else if (hw.appendCustomCamlQuery == false && listInfo.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                        of();
+                                }
+                                nn(hw.FolderMetadataRules);
+                                no(hw.ItemMetadataRules);
+                                iq = string.Empty;
+                                jwXnRZ();
+                                CwoPMZ(listInfo, ref br3p0Z, true);
+                                KSsPu = listInfo.__na125081a0ea7a5c88b26f709();
+                                currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
+                                E1WXf = listInfo.__na125081a0ea7a5c88b26f709();
+                                iRmysZ = listInfo.__nec6e1c77fb34b500939e1aa0();
+                                b.f.jYmgP = listInfo.b3xyB();
+                                b.f.bqc = listInfo.__n44743630dc4ac83e8f128480();
+                                // Root folder creation is forced on while this site is exported;
+                                // the task setting is restored afterwards for the later entries.
+                                bool createRootFolder = hw.FolderOptions.CreateRootFolder;
+                                hw.FolderOptions.CreateRootFolder = true;
+                                try
+                                {
+                                    if (ProcessCurrentSite(sitePath) == ListExporter.ProcessState.Break)
+                                        return ListExporter.ProcessState.Break;
+                                }
+                                finally
+                                {
+                                    hw.FolderOptions.CreateRootFolder = createRootFolder;
+                                }
+                            }
+                            else
+                            {
+                                // A null entry is logged and reported as a row with zero counts,
+                                // and the loop moves on.
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bap(), bg.baq());
+                                currentUrl = string.Empty;
+                                bWxRE = -700;
+                                xmw2z = sourcePath;
+                                kx = bg.agj();
+                                lj = bg.agl();
+                                rb();
+                                pq(E1WXf, ku, 0, 0, 0, 0);
+                                ri();
+                                kx = bg.bar();
+                                rj();
+                            }
+                        }
+                        catch (Exception ex)
+                        {
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bap(), bg.bas(), ex.Message);
+                        }
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bap(), ex.Message);
+            }
+            return ListExporter.ProcessState.None;
+        }
+        /// <summary>
+        /// Exports the site held in drDtpZ according to the type its URL resolves to, and records
+        /// the outcome in mh. It returns Break only on cancellation or the evaluation limit.
+        /// Exceptions are logged and give None.
+        /// </summary>
+        internal ListExporter.ProcessState ProcessCurrentSite(string sitePath)
+        {
+            try
+            {
+                rg(drDtpZ);
+                XqWYD();
+                lm = true;
+                // re() runs only when no URL is stored yet or the stored one differs from this
+                // site's URL.
+                if (TBRI1Z == null || TBRI1Z != drDtpZ.__na125081a0ea7a5c88b26f709())
+                    re();
+                if (ZLQ3L == bg.atz() || ZLQ3L == bg.aua() || ZLQ3L == bg.aex())
+                {
+                    kr = bg.bai();
+                    ks = bg.baj();
+                    Lrplb();
+                    RemoteObjectType objectType = default(RemoteObjectType);
+                    // The remote type reported through objectType chooses which branch below runs.
+                    object remoteObject = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
+                    if (objectType == RemoteObjectType.SPWeb)
+                    {
+                        // Establish Web for Processing
+                        bqo = 1;
+                        bqp = 0;
+                        __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
+                        KSsPu = web.__na125081a0ea7a5c88b26f709();
+                        kv = bg.ψ();
+                        lg = true;
+                        XewKZ = 0;
+                        if (nv(drDtpZ))
+                        {
+                            // Skipping the root URL length plus one also drops the separator after
+                            // the root. With a 20 character root, the relative path starts at
+                            // index 21.
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                        }
+                        else
+                        {
+                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            ku = string.Empty;
+                            lm = false;
+                            kx = bg.ape();
+                            rb();
+                            pq(E1WXf, ku, 0, 0, 0, 0);
+                        }
+                        // The order of these checks sets priority: a false bqm outranks
+                        // cancellation, and cancellation outranks the evaluation check. Only one
+                        // result is kept even when several conditions hold at once.
+                        if (bqm == false)
+                        { mh = ExportResult.CouldntContinue; }
+                        else if (bqn == true)
+                        { mh = ExportResult.InCompleteByCancellation; }
+                        else if (__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ() == false)
+                        { mh = ExportResult.InCompleteByEvalLimit; }
+                        else
+                        { mh = ExportResult.Complete; }
+                    }
+                    else if (objectType == RemoteObjectType.SPList)
+                    {
+                        // Establish Library for Processing
+                        bqo = 1;
+                        bqp = 0;
+                        __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
+                        KSsPu = list.__na125081a0ea7a5c88b26f709();
+                        kv = bg.ban();
+                        lg = true;
+                        XewKZ = 0;
+                        if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
+                            hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
+                        if (nv(drDtpZ))
+                        {
+                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                        }
+                        else
+                        {
+                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            ku = string.Empty;
+                            lm = false;
+                            kx = bg.ape();
+                            rb();
+                            pq(E1WXf, ku, 0, 0, 0, 0);
+                        }
+                        if (bqm == false)
+                        { mh = ExportResult.CouldntContinue; }
+                        else if (bqn == true)
+                        { mh = ExportResult.InCompleteByCancellation; }
+                        else if (__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ() == false)
+                        { mh = ExportResult.InCompleteByEvalLimit; }
+                        else
+                        { mh = ExportResult.Complete; }
+                    }
+                    else if (objectType == RemoteObjectType.SPFolder)
+                    {
+                        // Processing Folder
+                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        KSsPu = folder.__na125081a0ea7a5c88b26f709();
+                        lg = true;
+                        lo = true;
+                        // LastIndexOf returns -1 when the separator is absent. Adding one then
+                        // gives index 0, so the whole URL becomes the name.
+                        string folderName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        folderName = TruncateFileName(folderName);
+                        string folderPath = ia + bg.җ() + folderName;
+                        bqo = 1;
+                        bqp = 0;
+                        if (!a.l.dt(ia))
+                        {
+                            a.l.lDpGfZ(ia);
+                        }
+                        E1WXf = KSsPu;
+                        kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        ku = folderPath;
+                        bWxRE = 0;
+                        xmw2z = "";
+                        kw = "";
+                        kx = "";
+                        MB3y8Z = sitePath;
+                        if (hw.ItemMetadataRules.Count == 1)// if only one rule available Rule/Global condition will not be considered
+                            hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
+                        // When bqj is false, nothing is exported for this folder, but a result is
+                        // still computed below.
+                        if (bqj == true)
+                        {
+                            if (nv(drDtpZ))
+                            {
+                                oz(ia, folderName, (double)1, remoteObject, Guid.Empty, string.Empty);
+                            }
+                            else
+                            {
+                                lm = false;
+                                ku = string.Empty;
+                                kx = bg.ape();
+                                rb();
+                                pq(E1WXf, ku, 0, 0, 0, 0);
+                            }
+                        }
+                        // The local reference is dropped once the folder has been handled.
+                        remoteObject = null;
+                        if (bqm == false)
+                        { mh = ExportResult.CouldntContinue; }
+                        else if (bqn == true)
+                        { mh = ExportResult.InCompleteByCancellation; }
+                        else if (__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ() == false)
+                        { mh = ExportResult.InCompleteByEvalLimit; }
+                        else
+                        { mh = ExportResult.Complete; }
+                    }
+                    else if (objectType == RemoteObjectType.SPListItem)
+                    {
+                        // Establish Item for Processing
+                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        KSsPu = item.__na125081a0ea7a5c88b26f709();
+                        lo = true;
+                        string itemName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        itemName = TruncateFileName(itemName);
+                        string itemPath = ia + bg.җ() + itemName;
+                        bqo = 1;
+                        bqp = 0;
+                        if (hw.ItemMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
+                            hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
+                        if (!a.l.dt(ia))
+                        {
+                            a.l.lDpGfZ(ia);
+                        }
+                        E1WXf = KSsPu;
+                        kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        ku = itemPath;
+                        bWxRE = 0;
+                        xmw2z = "";
+                        kw = "";
+                        kx = "";
+                        MB3y8Z = sitePath;
+                        if (bqj == true)
+                        {
+                            if (nv(drDtpZ))
+                            {
+                                jZmJJZ(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
+                            }
+                            else
+                            {
+                                lm = false;
+                                ku = string.Empty;
+                                kx = bg.ape();
+                                rb();
+                                pq(E1WXf, ku, 0, 0, 0, 0);
+                            }
+                        }
+                        remoteObject = null;
+                        if (bqm == false)
+                        { mh = ExportResult.CouldntContinue; }
+                        else if (bqn == true)
+                        { mh = ExportResult.InCompleteByCancellation; }
+                        else if (__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ() == false)
+                        { mh = ExportResult.InCompleteByEvalLimit; }
+                        else
+                        { mh = ExportResult.Complete; }
+                    }
+                    else if (hw.__n092b58ae8835945738faf618() != bg.aex())
+                    {
+                        bWxRE = -3;
+                        kx = bg.bao();
+                        rb();
+                        pq(E1WXf, ku, 0, 0, 0, 0);
+                    }
+                }
+                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                // An unset result (zero) is treated like Complete here, so a run where no object
+                // type branch assigned a result still gets a final status chosen from HFGYp and
+                // lm.
+                if (mh == ExportResult.Complete || mh == 0)
+                {
+                    if (HFGYp > 0)
+                        kx = bg.aep();
+                    else if (lm == false)
+                        kx = bg.bal();
+                    else
+                        kx = bg.aeq();
+                }
+                else if (mh == ExportResult.CouldntContinue)
+                    kx = bg.aep();
+                else if (mh == ExportResult.InCompleteByEvalLimit)
+                    kx = bg.aer();
+                else if (mh == ExportResult.InCompleteByCancellation)
+                    kx = bg.aes();
+                j1TU1Z = 100;
+                Lrplb();
+                ri();
+                rj();
+                // Only the evaluation limit and cancellation stop the caller's loop.
+                // CouldntContinue and Complete return None, so the caller goes on to the next
+                // site.
+                if (mh == ExportResult.InCompleteByEvalLimit || mh == ExportResult.InCompleteByCancellation)
+                {
+                    return ListExporter.ProcessState.Break;
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bam(), ex.Message);
+            }
+            return ListExporter.ProcessState.None;
+        }
+        /// <summary>
+        /// Exports one search hit. When objectType is the default value, the object is resolved
+        /// from KSsPu first. Failures are logged and give None.
+        /// </summary>
+        internal ListExporter.ProcessState ProcessSearchResult(string sitePath, RemoteObjectType objectType, object remoteObject)
+        {
+            try
+            {
+                rg(drDtpZ);
+                XqWYD();
+                lm = true;
+                if (TBRI1Z == null || TBRI1Z != drDtpZ.__na125081a0ea7a5c88b26f709())
+                    re();
+                if (ZLQ3L != null && ZLQ3L == bg.aex())
+                {
+                    kr = bg.bai();
+                    ks = bg.baj();
+                    E1WXf = KSsPu;
+                    kt = KSsPu;
+                    lf = "";
+                    OOkLy = 1;
+                    ku = ia;
+                    lc = bg.aek();
+                    ld = bg.aek();
+                    Lrplb();
+                    // A default type means the caller passed no resolved object, so it is looked
+                    // up here by URL.
+                    if (objectType == default(RemoteObjectType))
+                    {
+                        remoteObject = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    }
+                    TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                    // Shallow enumeration, or any type ordered below SPWeb, selects afv. Folder
+                    // and item branches also set afv themselves.
+                    if (hw.SearchRuleSettings.SearchEnumeration == SearchEnumerationLevel.Shallow || objectType < RemoteObjectType.SPWeb)
+                        lk = bg.afv();
+                    else
+                        lk = bg.bak();
+                    // The type is still default after lookup, so the URL could not be resolved. It
+                    // is reported unless YkOpB is set.
+                    if (objectType == default(RemoteObjectType))
+                    {
+                        if (YkOpB == false)
+                        {
+                            bWxRE = -700;
+                            OOkLy = 0;
+                            kx = bg.agf();
+                            xmw2z = bg.agg();
+                            rb();
+                            pq(E1WXf, ku, 0, 0, 0, 0);
+                            ri();
+                            rj();
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.agi(), objectType.ToString(), KSsPu);
+                        }
+                    }
+                    else if (objectType == RemoteObjectType.SPWeb && hw.SearchRuleSettings.SearchEnumeration == SearchEnumerationLevel.Shallow)
+                    {
+                        bqo = 1;
+                        bqp = 0;
+                        __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
+                        KSsPu = web.__na125081a0ea7a5c88b26f709();
+                        if (nv(drDtpZ))
+                        {
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                        }
+                        else
+                        {
+                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            ku = string.Empty;
+                            lm = false;
+                            kx = bg.ape();
+                            rb();
+                            pq(E1WXf, ku, 0, 0, 0, 0);
+                        }
+                        if (bqm == false)
+                        { mh = ExportResult.CouldntContinue; }
+                        else if (bqn == true)
+                        { mh = ExportResult.InCompleteByCancellation; }
+                        else if (__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ() == false)
+                        { mh = ExportResult.InCompleteByEvalLimit; }
+                        else
+                        { mh = ExportResult.Complete; }
+                    }
+                    else if (objectType == RemoteObjectType.SPList && hw.SearchRuleSettings.SearchEnumeration == SearchEnumerationLevel.Shallow)
+                    {
+                        bqo = 1;
+                        bqp = 0;
+                        __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a list = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
+                        KSsPu = list.__na125081a0ea7a5c88b26f709();
+                        if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
+                            hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
+                        if (nv(drDtpZ))
+                        {
+                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                        }
+                        else
+                        {
+                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            ku = string.Empty;
+                            lm = false;
+                            kx = bg.ape();
+                            rb();
+                        }
+                        if (bqm == false)
+                        { mh = ExportResult.CouldntContinue; }
+                        else if (bqn == true)
+                        { mh = ExportResult.InCompleteByCancellation; }
+                        else if (__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ() == false)
+                        { mh = ExportResult.InCompleteByEvalLimit; }
+                        else
+                        { mh = ExportResult.Complete; }
+                    }
+                    else if (objectType == RemoteObjectType.SPFolder)
+                    {
+                        lk = bg.afv();
+                        __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
+                        KSsPu = folder.__na125081a0ea7a5c88b26f709();
+                        lo = true;
+                        string folderName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        folderName = TruncateFileName(folderName);
+                        string folderPath = ia + bg.җ() + folderName;
+                        bqo = 1;
+                        bqp = 0;
+                        if (hw.ItemMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
+                            hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
+                        if (!a.l.dt(ia))
+                        {
+                            a.l.lDpGfZ(ia);
+                        }
+                        E1WXf = KSsPu;
+                        kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        ku = folderPath;
+                        bWxRE = 0;
+                        xmw2z = "";
+                        kw = "";
+                        kx = "";
+                        if (bqj == true)
+                        {
+                            if (nv(drDtpZ))
+                            {
+                                oz(ia, folderName, (double)1, remoteObject, Guid.Empty, string.Empty);
+                            }
+                            else
+                            {
+                                lm = false;
+                                ku = string.Empty;
+                                kx = bg.ape();
+                                rb();
+                                pq(E1WXf, ku, 0, 0, 0, 0);
+                            }
+                        }
+                        remoteObject = null;
+                        if (bqm == false)
+                        { mh = ExportResult.CouldntContinue; }
+                        else if (bqn == true)
+                        { mh = ExportResult.InCompleteByCancellation; }
+                        else if (__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ() == false)
+                        { mh = ExportResult.InCompleteByEvalLimit; }
+                        else
+                        { mh = ExportResult.Complete; }
+                    }
+                    else if (objectType == RemoteObjectType.SPListItem)
+                    {
+                        lk = bg.afv();
+                        // Establish Item for Processing
+                        __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
+                        KSsPu = item.__na125081a0ea7a5c88b26f709();
+                        lo = true;
+                        string itemName = KSsPu.Substring(KSsPu.LastIndexOf(bg.җ()) + 1);
+                        itemName = TruncateFileName(itemName);
+                        string itemPath = ia + bg.җ() + itemName;
+                        bqo = 1;
+                        bqp = 0;
+                        if (hw.ItemMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
+                            hw.ItemRuleSettings.ExportIfRuleSatisfied = true;
+                        if (!a.l.dt(ia))
+                        {
+                            a.l.lDpGfZ(ia);
+                        }
+                        E1WXf = KSsPu;
+                        kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        ku = itemPath;
+                        bWxRE = 0;
+                        xmw2z = "";
+                        kw = "";
+                        kx = "";
+                        if (bqj == true)
+                        {
+                            if (nv(drDtpZ))
+                            {
+                                jZmJJZ(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
+                            }
+                            else
+                            {
+                                lm = false;
+                                ku = string.Empty;
+                                kx = bg.ape();
+                                rb();
+                                pq(E1WXf, ku, 0, 0, 0, 0);
+                            }
+                        }
+                        remoteObject = null;
+                        if (bqm == false)
+                        { mh = ExportResult.CouldntContinue; }
+                        else if (bqn == true)
+                        { mh = ExportResult.InCompleteByCancellation; }
+                        else if (__na4e095aa78f13ad9dfa25156.__nb572e6d50f507556cf64d7e2.xc3OUZ() == false)
+                        { mh = ExportResult.InCompleteByEvalLimit; }
+                        else
+                        { mh = ExportResult.Complete; }
+                    }
+                }
+                // AkYR6 runs for every search hit, even when no branch ran.
+                AkYR6();
+                TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+                if (mh == ExportResult.Complete || mh == 0)
+                {
+                    if (HFGYp > 0)
+                        kx = bg.aep();
+                    else if (lm == false)
+                        kx = bg.bal();
+                    else
+                        kx = bg.aeq();
+                }
+                else if (mh == ExportResult.CouldntContinue)
+                    kx = bg.aep();
+                else if (mh == ExportResult.InCompleteByEvalLimit)
+                    kx = bg.aer();
+                else if (mh == ExportResult.InCompleteByCancellation)
+                    kx = bg.aes();
+                j1TU1Z = 100;
+                Lrplb();
+                ri();
+                rj();
+                if (mh == ExportResult.InCompleteByEvalLimit || mh == ExportResult.InCompleteByCancellation)
+                {
+                    return ListExporter.ProcessState.Break;
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.agi(), ex.Message);
+            }
+            return ListExporter.ProcessState.None;
+        }
+        /// <summary>
+        /// Releases per-run resources in order: the reader, then the ho and hp state, then the site
+        /// object. A failure to close still emits the progress and status steps through the finally
+        /// block.
+        /// </summary>
+        internal override void __n62b29913badc1e235d352426()
+        {
+            try
+            {
+                if (A8vZiZ != null)
+                {
+                    // isClosed lets the finally block know that closing failed, so the status
+                    // steps still run.
+                    bool isClosed = true;
+                    try
+                    {
+                        lYCbiZ = "";
+                        li = new List<ListViewInformation>();
+                        M4gJ8 = new List<string>();
+                        A8vZiZ.Close();
+                        A8vZiZ = null;
+                        jk = null;
+                        if (hx != null)
+                        {
+                            hx.Clear();
+                            hx.Dispose();
+                            hx = null;
+                        }
+                    }
+                    catch (Exception ex)
+                    {
+                        isClosed = false;
+                        iq = ou(iq, bg.bae() + ex.Message);
+                        // Each close failure is counted, which later downgrades a Complete result.
+                        MUwWw++;
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.baf(), ex.Message);
+                    }
+                    finally
+                    {
+                        if (isClosed == false)
+                        {
+                            rg(drDtpZ);
+                            XqWYD();
+                            ri();
+                            rj();
+                        }
+                    }
+                }
+                if (ho != null)
+                {
+                    M9kQz(hm, hn);
+                }
+                if (hp != null)
+                {
+                    pu();
+                }
+                // The site object is disposed last, because the status steps in the finally block
+                // above still use it.
+                if (drDtpZ != null)
+                {
+                    drDtpZ.Dispose();
+                    drDtpZ = null;
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bag(), bg.bah(), ex.Message);
+            }
+            try
+            {
+                // The two connections are alternatives. At most one of them is closed per call.
+                if (Iok3gZ == false || ZLQ3L != bg.atz())
+                    hw.ExportItems.CloseConnection();
+                else if (Iok3gZ == false || ZLQ3L != bg.aex() || hw.SearchOptions.SearchBy != Pelvera.SPListX.Exporting.Model.SearchOptions.SearchOptionsType.BrowseMode)
+                    hw.SearchItems.CloseConnection();
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.bag(), ex.Message);
+            }
+            // A run that otherwise completed is downgraded to Incomplete when any error was
+            // counted in MUwWw, such as a failed close here or a failed batch file load.
+            if (mh == ExportResult.Complete && MUwWw > 0)
+                mh = ExportResult.Incomplete;
+        }
+        /// <summary>
+        /// Runs the named task and maps the export outcome to a RunTaskResult. An exception is
+        /// logged, and the result stays Incomplete.
+        /// </summary>
+        public RunTaskResult RunTask(string taskName, ref bool isScheduledRun)
+        {
+            gc = taskName;
+            // Starts as Incomplete, so an exception thrown before the result mapping still reports
+            // Incomplete.
+            RunTaskResult runResult = RunTaskResult.Incomplete;
+            try
+            {
+                TaskRunnerEventSource.__nb394c3d17d2110ec285b16dc(bg.bab(), "", "", 0, 0, 0UL, 0UL, 0UL, 0UL, 0UL);
+                // The output folder must exist before the settings files are copied into it.
+                if (!a.l.dt(gd))
+                {
+                    a.l.lDpGfZ(gd);
+                }
+                hw = Pelvera.SPListX.Exporting.Model.TaskSettings.fq(gc, ZLQ3L);
+                // Stored credentials are loaded only for scheduled runs that saved them.
+                // Interactive runs keep the values gf and gg already hold.
+                if (isScheduledRun == true && hw.SourceSite.SaveCredentials == true)
+                {
+                    gg = __na963f81adc3205f5338c655e.Qen7jZ.__n09be94e686474b4080022170(hw.SourceSite.DomainUserName);
+                    gf = gg;
+                }
+                rd();
+                // File.Copy without overwrite throws if the target already exists or the source is
+                // missing. That exception lands in the catch, and the run reports Incomplete. Only
+                // the second copy is guarded by a File.Exists check.
+                File.Copy(hw.__nf3b3e284c7396f679a235f15(), gd + bg.bac());
+                if (File.Exists(hw.__n935c461d61014fb1406ceab9()))
+                {
+                    File.Copy(hw.__n935c461d61014fb1406ceab9(), gd + bg.bad());
+                }
+                iv = hw.FileOptions.MaxAllowedFileNameLength;
+                // A configured length of zero or less disables file name truncation. The folder
+                // flag below follows the same rule.
+                iu = iv > 0;
+                ix = hw.FolderOptions.MaxAllowedFolderNameLength;
+                iw = ix > 0;
+                __n4298f007b9e97f2cb81a2057();
+                jn.Clear();
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), mh.ToString());
+                if (mh == ExportResult.Complete)
+                {
+                    runResult = RunTaskResult.Complete;
+                }
+                else if (mh == ExportResult.CouldntContinue || mh == 0)
+                {
+                    runResult = RunTaskResult.Incomplete;
+                }
+                else if (mh == ExportResult.InCompleteByEvalLimit)
+                {
+                    runResult = RunTaskResult.Evaluation;
+                }
+                else if (mh == ExportResult.InCompleteByCancellation)
+                {
+                    runResult = RunTaskResult.Cancelled;
+                }
+                // Progress is forced to 100 and the counters are reset after the mapping. Another
+                // task run on this instance then starts from zero.
+                ln = true;
+                j1TU1Z = 100;
+                Lrplb();
+                XTG6kZ = 0;
+                GfrrfZ = 0;
+                E0Sjd = 0;
+                h8Yv8 = 0;
+                jb = 0;
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), taskName, ex.Message);
+            }
+            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.ajx(), runResult.ToString());
+            return runResult;
+        }
+        /// <summary>
+        /// Sets kc and signals the runner. Returns false in every case, including when the signal
+        /// succeeds.
+        /// </summary>
+        public bool CancelTask()
+        {
+            try
+            {
+                kc = true;
+                C2TRfZ.__nb06bdf2b71adef520bb5f375(false);
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(this.GetType().ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, ex.Message);
+            }
+            return false;
+        }
+        /// <summary>
+        /// Picks a user name in this order: domain and user from the credential, then the user
+        /// alone, then a default based on the provider.
+        /// </summary>
+        private string GetCredentialUserName(ICredentials credentials)
+        {
+            string userName = string.Empty;
+
+            if (hw.SourceSite.Provider == StsProvider.SharePointOnline)
+            {
+                userName = bg.ajz();
+            }
+            else
+            {
+                userName = System.Environment.UserDomainName + bg.acq() + System.Environment.UserName;
+            }
+            try
+            {
+                if (credentials != null)
+                {
+                    // The cast throws when the credentials are not a NetworkCredential. The catch
+                    // then keeps the default name.
+                    NetworkCredential networkCredential = (NetworkCredential)credentials;
+                    if (!string.IsNullOrEmpty(networkCredential.Domain) && !string.IsNullOrEmpty(networkCredential.UserName))
+                        userName = networkCredential.Domain + bg.acq() + networkCredential.UserName;
+                    else if (!string.IsNullOrEmpty(networkCredential.UserName) && networkCredential.UserName.Contains(bg.aqj()))
+                        userName = networkCredential.UserName;
+                    else if (!string.IsNullOrEmpty(networkCredential.UserName))
+                        userName = networkCredential.UserName;
+                }
+            }
+            catch (Exception ex)
+            {
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.baa(), ex.Message);
+            }
+            return userName;
+        }
+        /// <summary>
+        /// Cuts the base name so that base plus extension fits the file name limit, then trims
+        /// spaces.
+        /// </summary>
+        private string TruncateFileName(string fileName)
+        {
+            string name = fileName;
+            string extension = "";
+            // Only the text from the last separator onward counts as the extension. Earlier
+            // separators stay in the base name, so the base can be cut in the middle of them.
+            if (name.IndexOf(bg.щ()) >= 0)
+            {
+                extension = name.Substring(name.LastIndexOf(bg.щ()));
+                name = name.Substring(0, name.LastIndexOf(bg.щ()));
+            }
+            if (iu == true)
+                name = TruncateName(name, iv - extension.Length);
+            // Trimming happens after the cut, so the result can be shorter than the limit when the
+            // cut ends in spaces.
+            name = name.Trim() + extension;
+            return name.Trim();
+        }
+        /// <summary>
+        /// Cuts a folder name to the folder limit. Unlike file names, no extension is kept aside.
+        /// </summary>
+        private string TruncateFolderName(string folderName)
+        {
+            string name = folderName;
+            if (iw == true)
+                name = TruncateName(name, ix);
+            return name.Trim();
+        }
+        private string TruncateName(string name, int maxLength)
+        {
+            // A zero or negative limit means no truncation, not an empty name.
+            if (name.Length <= maxLength || maxLength <= 0)
+                return name;
+            else return name.Substring(0, maxLength);
+        }
+        /// <summary>
+        /// Returns true only when the batch sheet loads into mj. In every case ip holds the status
+        /// text to show.
+        /// </summary>
+        private bool LoadBatchFile()
+        {
+            try
+            {
+                if (hw.ExportItems.fk(hw.BatchOptions.BatchFileName, hw.BatchOptions.BatchSheetName, out mj) == true)
+                {
+                    ip = bg.azu();
+                    return true;
+                }
+                else
+                {
+                    ip = bg.azv();
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azw(), bg.azx());
+                }
+            }
+            catch (Exception ex)
+            {
+                MUwWw++;
+                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.azy(), ex.Message);
+                // A missing file gets a fixed message. Otherwise the exception text itself is
+                // shown.
+                if (!File.Exists(hw.BatchOptions.BatchFileName))
+                    ip = bg.azz();
+                else
+                    ip = ex.Message.Trim();
+            }
+            return false;
+        }
+    }
+}

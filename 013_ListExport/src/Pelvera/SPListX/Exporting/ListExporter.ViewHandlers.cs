@@ -1,0 +1,615 @@
+namespace Pelvera.SPListX.Exporting
+{
+	using System;
+	using System.Collections.Generic;
+	using System.Linq;
+	using System.Xml;
+	using Pelvera.SPListX;
+	using Pelvera.SPListX.Exporting;
+	using __na20a411797ef57c2117596ae;
+	using __n9571a7e38acef1757c493517;
+	using __n8831e52a606fea458d2c00e5;
+	using Pelvera.SPListX.Exporting.ProcessManagement;
+	using System.Data;
+	using System.IO;
+	using System.Runtime.InteropServices;
+	using Pelvera.SharePoint.Remoting.RequestManagement;
+
+	public partial class ListExporter
+	{
+		/// <summary>
+		///     This class is responsible for exporting files in document library.
+		/// </summary>
+		private class ab : aa
+		{
+			/// <summary>
+			/// A zero te means the first Export call still has to read the total count.
+			/// </summary>
+			public ab()
+			{
+				QhSTl = string.Empty;
+				NR0vx = Guid.Empty;
+				bIbmf = string.Empty;
+				te = 0;
+			}
+
+			/// <summary>
+			///   Gets the xml content without Include, View and ViewFields tag in a CamlQuery.
+			/// </summary>
+			/// <param name="caml">The CamlQuery</param>
+			/// <returns>Xml content without Include, View and ViewFields tag in a CamlQuery</returns>
+			private XmlNode GetViewContentNode(string caml)
+			{
+				XmlNode returnXmlNode = null;
+				// returns the xml content without Include, View and ViewFields tag in a CamlQuery
+				try
+				{
+					if (!string.IsNullOrEmpty(caml))
+					{
+						XmlDocument tempXmlDocument = new XmlDocument();
+						// The resolver is cleared so the wrapped query cannot pull in external
+						// entities.
+						tempXmlDocument.XmlResolver = null;
+						// The query is wrapped by the abo and abp strings so fragments with
+						// several top-level nodes still parse; a parse error is logged and null is
+						// returned.
+						tempXmlDocument.LoadXml(bg.abo() + caml + bg.abp());
+						IEnumerable<XmlNode> elementView = tempXmlDocument.FirstChild.ChildNodes.Cast<XmlNode>().Where(element => element.Name.Equals(bg.Ө(), StringComparison.InvariantCultureIgnoreCase));
+						if (elementView.Count() > 0)
+						{
+							XmlNode returnView = elementView.FirstOrDefault();
+
+							if (returnView != null)
+							{
+								// Only the first child of the first matching element is taken;
+								// further children are dropped.
+								returnXmlNode = returnView.FirstChild;
+							}
+						}
+					}
+				}
+				catch (Exception obj)
+				{
+					__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
+				}
+				return returnXmlNode;
+			}
+
+			/// <summary>
+			///    Appends the specified filter using the caml. If View has filter tgs append it with AND operator.
+			/// </summary>
+			/// <param name="camlView">    The caml view.</param>
+			/// <param name="appendFilter">The append filter.</param>
+			/// <returns>
+			///    Appended caml query
+			/// </returns>
+			private string AppendFilter(string camlView, string appendFilter)
+			{
+				XmlNode viewContentNode = null;
+				XmlNode xmlNode        = null;
+
+				try
+				{
+					// The filter is parsed only when the view yields content; if either part is
+					// missing the filter alone is returned, discarding the view's own clause.
+					viewContentNode = GetViewContentNode(camlView);
+					//Appends the specified filter using the camlview.
+					if (viewContentNode != null)
+					{
+						xmlNode = GetViewContentNode(appendFilter);
+					}
+
+					if (xmlNode != null)
+					{
+						//Intialize the XMLDocument which returns the new camlview
+						XmlDocument doc = new XmlDocument();
+						//Create element as View 
+						XmlElement viewElement = doc.CreateElement(bg.Ө());
+						//Create the element that combines both nodes
+						XmlElement combineElement = doc.CreateElement(bg.abm());
+						//Returns a duplicate of the view node.
+						XmlNode viewCopy = doc.ImportNode(viewContentNode, true);
+						//Returns a duplicate of the filter node.
+						XmlNode filterCopy = doc.ImportNode(xmlNode, true);
+						//Appends the view element node at the specified XmlNode
+						doc.AppendChild(viewElement);
+						//Appends the combining element to the view element
+						viewElement.AppendChild(combineElement);
+						//Appends the node at the specified XmlNode
+						combineElement.AppendChild(viewCopy);
+						// Both nodes are imported, because nodes from other documents cannot be
+						// appended directly.
+						combineElement.AppendChild(filterCopy);
+						return viewElement.OuterXml;
+					}
+					else
+					{
+						return appendFilter;
+					}
+				}
+				catch (Exception caught)
+				{
+					__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.abn(), caught.Message);
+				}
+				return appendFilter;
+			}
+
+			public ListItemExportHandlerType qwP4V { get { return ListItemExportHandlerType.File; } }
+
+			/// <summary>
+			///   Export files stream data and write into packages / files in the disk.
+			/// </summary>
+			/// <param name="itemResult">The item result.</param>
+			public void Export(__nd9172e51a80f0712c934a77b itemResult)
+			{
+				// This handler returns at once for items the check flags, which the folder handler
+				// keeps instead.
+				if (itemResult.__n51b0e44f0f36780eba9f2d55())
+				{
+					return;
+				}
+
+				bool success = true;
+				__n39ffb7a14bf91d51421f087a listItem = null;
+
+				try
+				{
+					success = true;
+
+					// On the first call bqo takes the total count and bqp is left at 0, since te++
+					// yields the old value.
+					if (te == 0)
+					{
+						td.bqp = 0d;
+						td.bqo = ((__nac89c6f4c3baaaebcfa10cd7)itemResult).__nf39aa3e85a3b7f8f08a00fcd();
+						td.bqp = te++;
+					}
+					// When bqj is not set, the call only requests the file count and exports
+					// nothing.
+					if (!td.bqj)
+					{
+						td.ppyWz.RequestManager.ZYKeJ(RequestType.FilesCount);
+						return;
+					}
+					try
+					{
+						td.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
+
+						// Get spListItem
+						if ((int)drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						{
+							listItem = drDtpZ.FFk8VZ(itemResult.yOvfbZ());
+						}
+						else
+						{
+							listItem = drDtpZ.r0cFN(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
+						}
+						if (listItem.__ncaf97de34d89f8a7e0b0c006())
+						{
+							td.oz(G5yZ2, itemResult.Vr9RTZ(), 1d, listItem, NR0vx, QhSTl);
+						}
+					}
+					catch (Exception caught)
+					{
+						success = false;
+						td.bWxRE = -11;
+						td.kx = bg.aee();
+						td.xmw2z = caught.Message;
+						__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aef(), bg.aeg(), new object[] { caught.Message, caught.StackTrace });
+					}
+					finally
+					{
+						// Dispose all the objects which is going to be used again.
+						if (null != listItem)
+						{
+							// The item is disposed even on failure so it is not held across calls.
+							listItem.Dispose();
+							listItem = null;
+						}
+
+						if (!success)
+						{
+							td.rb();
+						}
+					}
+
+					// A progress line is logged every 100 attempts, never at zero.
+					if ((td.VQ4KzZ != 0)
+						&& (td.VQ4KzZ % 100 == 0))
+					{
+						__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aef(), bg.aeg(), bg.abf() + td.VQ4KzZ);
+					}
+				}
+				catch (Exception caught)
+				{
+					__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aef(), bg.aeh(), caught.Message);
+				}
+			}
+
+			public __n0d77f28bb91e25be3b67b950 GetQueryString(ref __n0d77f28bb91e25be3b67b950 query)
+			{
+				// From level 2 up, the query strings start with the prefix abh when no view is
+				// set.
+				if ((int)ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
+				{
+                    
+                    if (NR0vx.Equals(Guid.Empty))
+                    {
+						query.iNo03Z(bg.abh());
+						if (!string.IsNullOrEmpty(bIbmf)){
+							
+							// With a filter, the earlier call is followed by a second one that
+							// adds the filter after the prefix.
+							query.iNo03Z(bg.abh() + bIbmf);
+						}
+                    }
+					else if (string.IsNullOrEmpty(bIbmf))
+					{
+						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+					}
+					else
+					{
+						query.iNo03Z(bg.abh() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+					}
+				}
+                //SPListManager without Caml
+                else
+                {
+                    if (NR0vx.Equals(Guid.Empty))
+                    {
+                        if (string.IsNullOrEmpty(bIbmf))
+                        {
+                            // Without a view or a filter, the field named by abi is preferred over
+                            // abk; with neither field the query is empty.
+                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            {
+                                query.iNo03Z(bg.abj());
+                            }
+                            else if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
+                            {
+                                query.iNo03Z(bg.abl());
+                            }
+                            else
+								query.iNo03Z(String.Empty);
+                        }else
+                            query.iNo03Z(bIbmf);
+
+                    }
+                    else if (string.IsNullOrEmpty(bIbmf))
+                    {
+                        query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+                        query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                    }
+                    else
+                    {
+                        query.iNo03Z(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+                        query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+                    }
+                }
+
+				return query;
+			}
+
+			/// <summary>
+			///  Prepares to Document Library specific settings like user query string.
+			/// </summary>
+			/// <param name="runnerCore">        The export runner core.</param>
+			/// <param name="sourceList">        The source list.</param>
+			/// <param name="view">              The view.</param>
+			/// <param name="destinationUrl">    The destination URL.</param>
+			/// <param name="parentENodePath">   The parent E node path.</param>
+			public void Prepare(ListExporter runnerCore, __n91f896a55e0fb7e0201555a4 sourceList, __nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+			{
+				
+				td = runnerCore;
+				drDtpZ = sourceList;
+				ppyWz = drDtpZ.KsvQaZ();
+				G5yZ2 = destinationUrl;
+				QhSTl = parentENodePath;
+
+				if (view != null)
+				{
+					yfvVX = view;
+					NR0vx = view.__n75d6f53eed260574c386292f();
+				}
+				bIbmf = td.clImz;
+			}
+
+		}
+
+
+		/// <summary>
+		///     This class is responsible for exporting files and folders in document library.
+		/// </summary>
+		private class FilesAndFoldersHandler : aa
+		{
+			/// <summary>
+			/// A zero tk means the first Export call still has to read the total count.
+			/// </summary>
+			public FilesAndFoldersHandler()
+			{
+				bIbmf = string.Empty;
+				tk = 0;
+			}
+
+			/// <summary>
+			///   Gets the xml content without Include, View and ViewFields tag in a CamlQuery.
+			/// </summary>
+			/// <param name="caml">The CamlQuery</param>
+			/// <returns>Xml content without Include, View and ViewFields tag in a CamlQuery</returns>
+			private XmlNode GetViewContentNode(string caml)
+			{
+				XmlNode returnXmlNode = null;
+				// returns the xml content without Include, View and ViewFields tag in a CamlQuery
+				try
+				{
+					if (!string.IsNullOrEmpty(caml))
+					{
+						XmlDocument tempXmlDocument = new XmlDocument();
+						tempXmlDocument.XmlResolver = null;
+						tempXmlDocument.LoadXml(bg.abo() + caml + bg.abp());
+						IEnumerable<XmlNode> elementView = tempXmlDocument.FirstChild.ChildNodes.Cast<XmlNode>().Where(element => element.Name.Equals(bg.Ө(), StringComparison.InvariantCultureIgnoreCase));
+						if (elementView.Count() > 0)
+						{
+							XmlNode returnView = elementView.FirstOrDefault();
+
+							if (returnView != null)
+							{
+								returnXmlNode = returnView.FirstChild;
+							}
+						}
+					}
+				}
+				catch (Exception obj)
+				{
+					__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abq(), bg.abr(), new object[] { caml, obj.Message });
+				}
+				return returnXmlNode;
+			}
+
+			/// <summary>
+			///    Appends the specified filter using the caml. If View has filter tgs append it with AND operator.
+			/// </summary>
+			/// <param name="camlView">    The caml view.</param>
+			/// <param name="appendFilter">The append filter.</param>
+			/// <returns>
+			///    Appended caml query
+			/// </returns>
+			private string AppendFilter(string camlView, string appendFilter)
+			{
+				XmlNode viewContentNode = null;
+				XmlNode xmlNode = null;
+				
+				try
+				{
+					viewContentNode = GetViewContentNode(camlView);
+					//Appends the specified filter using the camlview.
+					if (viewContentNode != null)
+					{
+						xmlNode = GetViewContentNode(appendFilter);
+					}
+					
+					if (xmlNode != null)
+					{
+						//Intialize the XMLDocument which returns the new camlview
+						XmlDocument doc = new XmlDocument();
+						//Create element as View 
+						XmlElement viewNode = doc.CreateElement(bg.Ө());
+						//Create the element that combines both nodes
+						XmlElement filterNode = doc.CreateElement(bg.abm());
+						//Returns a duplicate of the view node.
+						XmlNode viewCopy = doc.ImportNode(viewContentNode, true);
+						//Returns a duplicate of the filter node.
+						XmlNode filterCopy = doc.ImportNode(xmlNode, true);
+						//Appends the view element node at the specified XmlNode
+						doc.AppendChild(viewNode);
+						//Appends the combining element to the view element
+						viewNode.AppendChild(filterNode);
+						//Appends the node at the specified XmlNode
+						filterNode.AppendChild(viewCopy);
+						filterNode.AppendChild(filterCopy);
+						//Gets the appended Caml query where filter and view nodes returns
+						return viewNode.OuterXml;
+					}
+					else
+					{
+						return appendFilter;
+					}
+				}
+				catch (Exception obj)
+				{
+					__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.abn(), obj.Message);
+				}
+				return appendFilter;
+			}
+
+			public ListItemExportHandlerType qwP4V { get { return ListItemExportHandlerType.Folder; } }
+
+			/// <summary>
+			///  Prepares to Document Library specific settings like user query string.
+			/// </summary>
+			/// <param name="runnerCore">        The export runner core.</param>
+			/// <param name="sourceList">        The source list.</param>
+			/// <param name="view">              The view.</param>
+			/// <param name="destinationUrl">    The destination URL.</param>
+			/// <param name="parentENodePath">   The parent E node path.</param>
+			public void Prepare(ListExporter runnerCore, __n91f896a55e0fb7e0201555a4 sourceList, __nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
+			{
+				tj = runnerCore;
+				// Unlike the file handler, the list and its manager are taken from the runner
+				// core, not from sourceList.
+				th = sourceList.__na125081a0ea7a5c88b26f709();
+				ti = destinationUrl;
+				PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
+				QhSTl = parentENodePath;
+				ppyWz = tj.ppyWz;
+				drDtpZ = tj.drDtpZ;
+				if (view != null)
+				{
+					NR0vx = view.__n75d6f53eed260574c386292f();
+					yfvVX = view;
+				}
+				bIbmf = tj.clImz;
+			}
+
+			public __n0d77f28bb91e25be3b67b950 GetQueryString(ref __n0d77f28bb91e25be3b67b950 query)
+			{
+				if ((int)ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() >= 2)
+				{
+					if (NR0vx.Equals(Guid.Empty))
+					{
+						if (string.IsNullOrEmpty(bIbmf))
+						{
+							query.iNo03Z(bg.abh());
+						}
+						else
+						{
+							// Folder queries use the prefix aec when a filter is present, not abh
+							// as the file handler does.
+							query.iNo03Z(bg.aec() + bIbmf);
+						}
+					}
+					else if (string.IsNullOrEmpty(bIbmf))
+					{
+						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+					}
+					else
+					{
+						query.iNo03Z(bg.aec() + AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+					}
+				}
+				else
+				{
+					//SPListManager without Caml
+					if (NR0vx.Equals(Guid.Empty))
+					{
+						
+						if (string.IsNullOrEmpty(bIbmf))
+						{
+							if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+							{
+								query.iNo03Z(bg.aed());
+							}
+							else if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
+							{
+								query.iNo03Z(bg.abl());
+							}
+							else
+								query.iNo03Z(String.Empty);
+						}else
+							query.iNo03Z(bIbmf);
+					}
+					else if (string.IsNullOrEmpty(bIbmf))
+					{
+						query.iNo03Z(yfvVX.iNqwMZ().iNqwMZ());
+						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+					}
+					else
+					{
+						query.iNo03Z(AppendFilter(yfvVX.iNqwMZ().iNqwMZ(), bIbmf));
+						query.__nd0dc69db8dcfebf47986b5ae(yfvVX.__n7833a596e91f83b1fc5ecb62());
+					}
+
+				}
+				
+				return query;
+			}
+
+			/// <summary>
+			///   Export files stream data and write into packages / files in the disk.
+			/// </summary>
+			/// <param name="itemResult">The item result.</param>
+			public void Export(__nd9172e51a80f0712c934a77b itemResult)
+			{
+				bool success = true;
+				__na01460f4534938b7c36e111a foldeListItemr = null;
+				try
+				{
+					success = true;
+
+					if (tk == 0)
+					{
+						tj.bqp = 0d;
+						tj.bqo = ((__nac89c6f4c3baaaebcfa10cd7)itemResult).__nf39aa3e85a3b7f8f08a00fcd();
+						tj.bqp = tk++;
+					}
+					if (!tj.bqj)
+					{
+						tj.ppyWz.RequestManager.ZYKeJ(RequestType.FoldersCount);
+						return;
+					}
+					// Only items that pass this check are folders worth exporting; all others are
+					// skipped.
+					if (!itemResult.__n51b0e44f0f36780eba9f2d55())
+					{
+						return;
+					}
+					foldeListItemr = null;
+					try
+					{
+						// Get spFolderItem
+						if ((int)drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						{
+							foldeListItemr = drDtpZ.Ifpm9(itemResult.yOvfbZ());
+						}
+						else
+						{
+							foldeListItemr = drDtpZ.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
+						}
+						if (null != foldeListItemr && foldeListItemr.__ncaf97de34d89f8a7e0b0c006())
+						{
+							tj.GfrrfZ++;
+							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n7c6805c69d6f2747d1d935f8();
+							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__n65f00f7251479e7f22027be3(tj.gc, tj.ZLQ3L, tj.hw.__n48427b9fcbd9ec5c6fe2d22f());
+							__na4e095aa78f13ad9dfa25156.__ne6f69c6e598b9249d3fb4eca.__nae8954d00b42c4f72eb3491d();
+							// Each folder gets a path from the parent path and a running number;
+							// tl is never reset, so numbers stay unique within this handler.
+							string currentENodePath = string.Format(bg.Ҹ(), QhSTl, tl += 1);
+
+							// When mBsTm returns false, bqp is increased here so the processed
+							// count still moves on.
+							if (!tj.mBsTm(itemResult.__n8de5f258ea26856270be522a(), ti, tj.hw.FolderOptions.ImportWithFolderStructure, 1d, foldeListItemr, yfvVX, new ah(currentENodePath)))
+							{
+								tj.bqp++;
+								tj.Lrplb();
+							}
+						}
+						else
+						{
+							__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.adx(), bg.ady());
+						}
+					}
+					catch (Exception caught)
+					{
+						success = false;
+						tj.bWxRE = -11;
+						tj.kx = bg.adz();
+						tj.xmw2z = caught.Message;
+						__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.abe(), bg.adx(), caught.Message);
+					}
+					finally
+					{
+						// Dispose all the objects which is going to be used again.
+						if (null != foldeListItemr)
+						{
+							foldeListItemr.Dispose();
+							foldeListItemr = null;
+						}
+						if (!success)
+						{
+							tj.rb();
+						}
+					}
+				}
+				catch (Exception caught)
+				{
+					__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aea(), bg.aeb(), caught.Message);
+				}
+			}
+		}
+	}
+}
