@@ -17,7 +17,7 @@ using IXPlicaList = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;
 
 namespace Migrator.Tests
 {
-    // The engine's list permission step (MetadataImporter.7's MigrateListPermissions, which TaskRunnerCore.26 calls when
+    // The engine's list permission step (MetadataImporter.ListPermissions's MigrateListPermissions, which TaskRunnerCore.MigratePermissions calls when
     // the task migrates list permissions): between two sites of the SharePoint stand-in (127.0.0.1, a free port), with the
     // runner's lists and webs as its run sets them.
     public class ListPermissionsTests : IDisposable
@@ -87,7 +87,7 @@ namespace Migrator.Tests
             task.PermissionSettings.migratePermissionsRegardLessOfInheritance = inheritance;
             Action<string, object> set = (name, value) => typeof(TaskRunnerCore).GetField(name, Flags).SetValue(runner, value);
             set("_taskSettings", task);
-            // The permission mapping the run loads from the task's template (TaskRunnerCore.43): none here.
+            // The permission mapping the run loads from the task's template (TaskRunnerCore.BeginExportProcess): none here.
             set("_permissionMappingSettings", Pelvera.XPlica.UserMappingSettings.CreateInstance(task.Lookup.PermissionMappingTemplate, false, false, true, false));
             set("_sourceWeb", sourceWeb);
             set("_destinationWeb", destinationWeb);

@@ -304,7 +304,7 @@ namespace Migrator.Tests
             runner.WriteImportedItems(folder, itemsFile);
         }
 
-        // A run's activity log (TaskRunnerCore.60) gives each row a value under each column of its header.
+        // A run's activity log (TaskRunnerCore.ActivityTracking) gives each row a value under each column of its header.
         [Fact]
         public void ActivityLogRowHasAValueForEachHeaderColumn()
         {

@@ -19,8 +19,8 @@ using Resource = Pelvera.XPlica.Exporting.XPlicaListManagement15.Resource;
 
 namespace Migrator.Tests
 {
-    // The migration rule checks of a list and its folders (TaskRunnerCore.4.2's PrepareListExport and PrepareFolderExport,
-    // as .15 calls them before it exports a folder), on a library of the SharePoint stand-in, with the rule table the run
+    // The migration rule checks of a list and its folders (TaskRunnerCore.RuleChecks's PrepareListExport and PrepareFolderExport,
+    // as .ExportFolder calls them before it exports a folder), on a library of the SharePoint stand-in, with the rule table the run
     // builds (TaskRunnerCore15's PrepareMetadataRuleTableStructure).
     public class RuleExportTests : IDisposable
     {

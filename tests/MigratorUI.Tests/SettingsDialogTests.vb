@@ -70,7 +70,7 @@ Public Class SettingsDialogTests
     End Sub
 
     ' What the agent settings dialog saves is what the runner reads into the batch options it reaches 040's agent with
-    ' (TaskRunnerCore.43.cs:67-77, at the start of its run). No first-commit window opens the dialog: it is opened directly.
+    ' (TaskRunnerCore.BeginExportProcess.cs:67-77, at the start of its run). No first-commit window opens the dialog: it is opened directly.
     <Fact>
     Public Sub AgentSettingsSaveIsWhatTheRunnerTakesIntoTheBatchOptions()
         ' Server names of this run alone: a file left by another run under either name can't pass.

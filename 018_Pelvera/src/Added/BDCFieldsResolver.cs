@@ -1,5 +1,5 @@
 // The client of the site's external-data resolve web service (/_vti_bin/BDCFieldsResolver.asmx) in the engine's proxy
-// namespace, beside its ResolveStatus (missing from the first commit): TaskRunnerCore.19's Resolve finds the entity instance
+// namespace, beside its ResolveStatus (missing from the first commit): TaskRunnerCore.BusinessDataValues's Resolve finds the entity instance
 // of an external system whose column holds a value and takes the instance's identifier on a unique or multiple match.
 // Part 010 (which references this part) holds the same contract under its own proxy namespace, with its own ResolveStatus.
 // The stand-in server in stubs/ serves no such endpoint: there the call fails and Resolve logs it and returns no value.

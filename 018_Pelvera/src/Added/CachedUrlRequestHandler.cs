@@ -1,4 +1,4 @@
-// The page reader TaskRunnerCore.15 creates per linked page, and .2 per web part page under the name FileData (csproj
+// The page reader TaskRunnerCore.ExportFolder creates per linked page, and .ExportWeb per web part page under the name FileData (csproj
 // alias) with its ReadFile (missing from the first commit): it hands the content of the web's file at that URL, read through the web's own connection (032's SPWeb.GetFile and SPFile.OpenBinary); null when
 // the web holds no file there.
 using System.IO;

@@ -1,5 +1,5 @@
-// The comparison node of the CAML query model (missing from the first commit), written from its callers (TaskRunnerCore .20
-// and .11.2: Criteria.Eq(field, type, value[, utc]), ..., IsNull(field), joined by Operator.And/Or) and from CriteriaType,
+// The comparison node of the CAML query model (missing from the first commit), written from its callers (TaskRunnerCore .FileImportSetup
+// and .OtherVersion.FileInfo: Criteria.Eq(field, type, value[, utc]), ..., IsNull(field), joined by Operator.And/Or) and from CriteriaType,
 // which names its comparisons: <Eq><FieldRef Name='field'/><Value Type='type'>value</Value></Eq>.
 using System.Security;
 using System.Text;

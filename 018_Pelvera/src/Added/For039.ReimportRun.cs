@@ -1,6 +1,6 @@
 // The re-import run (039, job 4): the re-import filter (039 ReImportFilter.Save) saves the task with
 // CreatedThroughReimportFeature and its ticked entries in TaskSettingsReimportCSVFile; the runner's re-import path
-// (RunTask .55, BeginExportProcess .43) runs under _isTaskReimport, which a runner of such a saved task takes from it.
+// (RunTask .RunTask, BeginExportProcess .BeginExportProcess) runs under _isTaskReimport, which a runner of such a saved task takes from it.
 using Pelvera.XPlica.Exporting.Model;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement

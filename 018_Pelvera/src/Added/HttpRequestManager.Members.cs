@@ -1,5 +1,5 @@
-// What the engine's TaskRunnerCore partials (.cs, .2, .3, .4, .5, .6, .7, .8, .13, .15, .16, .17, .18, .21, .22, .25, .26,
-// .30, .37, .39, .40, .44, .45, .47, .49, .54, .55, .56, .61) call on the connection (part 032's HttpRequestManager) and read
+// What the engine's TaskRunnerCore partials (.cs, .ExportWeb, .ListWebParts, .ExportListItem, .ItemPermissions, .ObjectPermissions, .DestinationAssociation, .CreateList, .FolderItemsAndAttachments, .ExportFolder, .MigrateList, .EnumerateList, .ProcessList, .ImportFile, .ImportFolderItem, .ListViews, .MigratePermissions,
+// .CreateNewItem, .SystemUserMapping, .PersistMetadata, .PersistSystemData, .ExportProcess, .InventoryProcess, .AssociateWorkflows, .WorkflowDefinitions2013, .PrepareExport, .RunTask, .ListsAndMetadataFiles, .ExportControllers) call on the connection (part 032's HttpRequestManager) and read
 // of its server version (032's SPVersion) under the names other versions gave them: missing from the first commit.
 // Requests go to 032's SendRequest, client contexts to its CreateClientContext (one shared context per URL, whose
 // Dispose leaves it usable). The request switches the runner sets and reads back (publish, CSOM rules, time-outs,

@@ -2,7 +2,7 @@
 // TaskRunnerCore partials read it by. Missing from the first commit: RemoteObjectModel's class holds only the
 // names 023 and ListDetailsCache use. Each member hands on to the 032 list it wraps (IXPlicaList.List), to the
 // list's web (the site, server and store the partials name) or to its fields and content types.
-// Callers: TaskRunnerCore.4, .5, .6, .9, .11, .13-.19, .21-.26, .30-.34, .36, .38, .39, .45, .54-.56, .59-.61.
+// Callers: TaskRunnerCore.ExportListItem, .ItemPermissions, .ObjectPermissions, .ReferenceColumns, .WorkflowConfigFiles, .FolderItemsAndAttachments, .WriteListItem, .ExportFolder, .MigrateList, .EnumerateList, .ProcessList, .BusinessDataValues, .ImportFile, .ImportFolderItem, .CreateSiteAndFolders, .FolderImport, .ListViews, .MigratePermissions, .CreateNewItem, .UpdateItems, .MetadataValues, .ColumnValues, .SpecificValues, .SystemDatesAndUsers, .ContentTypeAndComments, .PersistMetadata, .InventoryProcess, .PrepareExport, .RunTask, .ListsAndMetadataFiles, .MetadataRuleRows, .ActivityTracking, .ExportControllers.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -94,7 +94,7 @@ namespace Pelvera.XPlica.Exporting
             /// <summary>The list's template number (TaskRunnerCore.Names' SPListType).</summary>
             public int ListType => list.List.ServerTemplate;
 
-            /// <summary>The list's template number under the name .4 tests the newsfeed (MicroFeed, 544) list by.</summary>
+            /// <summary>The list's template number under the name .ExportListItem tests the newsfeed (MicroFeed, 544) list by.</summary>
             public int FeatureIds => list.List.ServerTemplate;
 
             /// <summary>The list's root folder.</summary>
@@ -140,9 +140,9 @@ namespace Pelvera.XPlica.Exporting
 
         public static void SetDateFormat(this IXPlicaList list, string format) => SetMask(list.List, format ?? string.Empty, null);
         public static void SetTimeFormat(this IXPlicaList list, string format) => SetMask(list.List, null, format ?? string.Empty);
-        // .17 sets the date half of the mask under this name (beside SetTimeFormat), as .18 does with SetDateFormat.
+        // .EnumerateList sets the date half of the mask under this name (beside SetTimeFormat), as .ProcessList does with SetDateFormat.
         public static void SetCalendarType(this IXPlicaList list, string format) => SetMask(list.List, format ?? string.Empty, null);
-        // .17 and .18 set how user values are resolved under these names.
+        // .EnumerateList and .ProcessList set how user values are resolved under these names.
         public static void LoadProperty(this IXPlicaList list, UserIDQueryType queryType) => list.List.UserValueType = queryType;
         public static void SetNTNameQueryType(this IXPlicaList list, UserIDQueryType queryType) => list.List.UserValueType = queryType;
 
@@ -157,7 +157,7 @@ namespace Pelvera.XPlica.Exporting
         public static int GetListType(this IXPlicaList list) => list.List.BaseType;
         public static int DataType(this IXPlicaList list) => list.List.BaseType;
         public static int GetCategory(this IXPlicaList list) => list.List.BaseType;
-        // 1 for a document library, whose values are written through RPC (.19 then names the field by its RPC name).
+        // 1 for a document library, whose values are written through RPC (.BusinessDataValues then names the field by its RPC name).
         public static int GetUpdateMode(this IXPlicaList list) => list.List.BaseType;
 
         public static bool IsListModerated(this IXPlicaList list) => list.List.EnableModeration;
@@ -190,9 +190,9 @@ namespace Pelvera.XPlica.Exporting
         public static SPWeb GetStore(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb Context(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb GetList_ContainedWeb(this IXPlicaList list) => list.List.ParentWeb;
-        // The list's web as .54 hands it to the web cache (WebDetailsCache) and reads the admin URL from it.
+        // The list's web as .PrepareExport hands it to the web cache (WebDetailsCache) and reads the admin URL from it.
         public static SPWeb ClientList(this IXPlicaList list) => list.List.ParentWeb;
-        // The repository .38 resolves users through (the destination web when there is no list).
+        // The repository .ContentTypeAndComments resolves users through (the destination web when there is no list).
         public static SPWeb GetRepository(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb GetSiteInfo(this IXPlicaList list) => list.List.ParentWeb.TopRoot;
         public static bool IsPublishingSite(this IXPlicaList list) => list.List.ParentWeb.IsPublishingFeatureActivated();
@@ -213,7 +213,7 @@ namespace Pelvera.XPlica.Exporting
         public static Dictionary<string, string> GetDefaultColumnValues(this IXPlicaList list, string serverRelativeUrl, SPFolder folder) => list.List.GetDefaultValues(serverRelativeUrl, folder);
         public static Dictionary<string, string> GetDefaultMetadataKeyValue(this IXPlicaList list, string serverRelativeUrl, SPFolder folder) => list.List.GetDefaultValues(serverRelativeUrl, folder);
 
-        // The list by another name (as .47 reads the web's lists through SPWeb.GetSafeWebPartValue).
+        // The list by another name (as .AssociateWorkflows reads the web's lists through SPWeb.GetSafeWebPartValue).
         public static Guid GetGuid(this IXPlicaList list) => list.List.ID;
         /// <summary>True when the lookup found the list.</summary>
         public static bool HasValue(this IXPlicaList list) => list != null;
@@ -248,12 +248,12 @@ namespace Pelvera.XPlica.Exporting
         }
 
         // The web's permissions and users, reached through the list (the group manager, the source-to-destination user
-        // lookup and the hashed user service of the renamed copy: MetadataImporter.24 reads the server name through it).
+        // lookup and the hashed user service of the renamed copy: MetadataImporter.MigrateContent reads the server name through it).
         public static SPWeb getCSGroupManager(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb getSourceToDestinationUserIDandEmail(this IXPlicaList list) => list.List.ParentWeb;
         public static SPWeb KsvQaZ(this IXPlicaList list) => list.List.ParentWeb;
 
-        /// <summary>The kind of source the list is: 1, a SharePoint list (the run's lists always are; .40 checks attachment names then).</summary>
+        /// <summary>The kind of source the list is: 1, a SharePoint list (the run's lists always are; .PersistSystemData checks attachment names then).</summary>
         public static int GetSiteType(this IXPlicaList list) => 1;
         /// <summary>True for a site pages library (template 119), whose modern pages go through the page import.</summary>
         public static bool IsModernPagesLibrary(this IXPlicaList list) => list.List.ServerTemplate == 119;
@@ -261,7 +261,7 @@ namespace Pelvera.XPlica.Exporting
         public static int GetServerTimeZone(this IXPlicaList list) => list.List.TimeZone;
         public static int GetSourceTimeZone(this IXPlicaList list) => list.List.TimeZone;
 
-        // Content approval, which .17 and .18 switch on for the length of an export and back.
+        // Content approval, which .EnumerateList and .ProcessList switch on for the length of an export and back.
         public static bool GetDraftRequired(this IXPlicaList list) => list.List.EnableModeration;
         public static bool SetDraftRequired(this IXPlicaList list, bool required) => list.SetContentApprovalSettings(required);
         public static bool SetContentApprovalSettings(this IXPlicaList list, bool enabled)
@@ -275,7 +275,7 @@ namespace Pelvera.XPlica.Exporting
         public static SPFolder CreateNewFolderItem(this IXPlicaList list, System.Xml.XmlNode folderNode) => list.List.GetFolder(folderNode);
         /// <summary>The item whose value in this field (its id) is the one given.</summary>
         public static SPListItem GetItemByItemId(this IXPlicaList list, SPField field, object value) => list.List.GetItemByReference(field, Convert.ToString(value, CultureInfo.InvariantCulture));
-        // The list's document library enumeration (.55): the list itself, which finds the object at a path under its
+        // The list's document library enumeration (.RunTask): the list itself, which finds the object at a path under its
         // root folder (ReflectedSourceUrl) through its web.
         public static IXPlicaList InitiateDocumentLibEnumeration(this IXPlicaList list) => list;
         public static object EnumerateSourceFolder(this IXPlicaList list, string url, ref RemoteObjectType objectType) => list.List.ParentWeb.GetRemoteObject(url, ref objectType);

@@ -1,10 +1,10 @@
 // More of the run's list (IXPlicaList: RemoteObjectModel's list over 032's SPList) under the names the main version's
 // TaskRunnerCore partials read it by: missing from the first commit. Each member hands on to the 032 list it wraps, its
-// web or its connection. Callers: TaskRunnerCore.4 (IsMigratableListType), .15 (DataView, MigrateLinkFiles), .16
-// (SPListSchema), .18 (SetRequestCompleteDelegation), .20 (TypedObject, DoesSupportContentApproval), .23
-// (GetFileFolderObjectType), .25 (GetSPPlatformInformation, GetItemId), .32 (RootFolderType, IsMOSSSharePointVersion),
-// .36 (IsRoot), .46 (VersionFamily, GetRawBaseURL, CreateContentType), .48 (DefaultViewUrl), .52 (GetJustURL,
-// GetListTemplateName), .53 (GetServerControlDetails), .61 (OnPremsiseLists), .Export (GetStatus, GetCultureName,
+// web or its connection. Callers: TaskRunnerCore.ExportListItem (IsMigratableListType), .ExportFolder (DataView, MigrateLinkFiles), .MigrateList
+// (SPListSchema), .ProcessList (SetRequestCompleteDelegation), .FileImportSetup (TypedObject, DoesSupportContentApproval), .CreateSiteAndFolders
+// (GetFileFolderObjectType), .ListViews (GetSPPlatformInformation, GetItemId), .MetadataValues (RootFolderType, IsMOSSSharePointVersion),
+// .SystemDatesAndUsers (IsRoot), .CreateContentTypes (VersionFamily, GetRawBaseURL, CreateContentType), .AssociateWorkflows2013 (DefaultViewUrl), .TemplatesAndNavigation (GetJustURL,
+// GetListTemplateName), .PauseWorkflows (GetServerControlDetails), .ExportControllers (OnPremsiseLists), .Export (GetStatus, GetCultureName,
 // GetTimeZoneOffset).
 using System;
 using System.Collections.Generic;
@@ -21,32 +21,32 @@ namespace Pelvera.XPlica.Exporting
         extension(IXPlicaList list)
         {
             /// <summary>
-            /// The list's document format class for .32's form and library updates: a form library (template 115), a
+            /// The list's document format class for .MetadataValues's form and library updates: a form library (template 115), a
             /// document library (base type 1) or a plain list.
             /// </summary>
             public XPlicaListManagement15.FolderType RootFolderType
                 => list.List.ServerTemplate == 115 ? XPlicaListManagement15.FolderType.XMLFormLibrary
                     : (list.List.BaseType == 1 ? XPlicaListManagement15.FolderType.DocLib : XPlicaListManagement15.FolderType.List);
 
-            /// <summary>True when the list's server is an on-premises one (the checkout path of .32).</summary>
+            /// <summary>True when the list's server is an on-premises one (the checkout path of .MetadataValues).</summary>
             public bool IsMOSSSharePointVersion => list.List.RequestManager.SharepointType == SharePointType.SharePointOnPremise;
 
             /// <summary>The list's field schema, as the CAML query of the item rules is built against it (CAMLSettings.GetCAMLProperties).</summary>
             public IEnumerable<SPField> DataView => list.List.Fields.Cast<SPField>();
             public IEnumerable<SPField> SPListSchema => list.List.Fields.Cast<SPField>();
 
-            /// <summary>The list's field definitions (032's list XML) that .61 picks the on-premises export query by.</summary>
+            /// <summary>The list's field definitions (032's list XML) that .ExportControllers picks the on-premises export query by.</summary>
             public XmlElement OnPremsiseLists => list.List.fieldsXml;
 
-            /// <summary>The address of the list's default view (.48 opens its client context there).</summary>
+            /// <summary>The address of the list's default view (.AssociateWorkflows2013 opens its client context there).</summary>
             public Uri DefaultViewUrl => new Uri(new Uri(list.List.ParentWeb.Url), list.List.DefaultViewUrl ?? string.Empty);
 
-            /// <summary>The 032 list itself, whose template and base type .20 writes to the rule row.</summary>
+            /// <summary>The 032 list itself, whose template and base type .FileImportSetup writes to the rule row.</summary>
             public SPList TypedObject => list.List;
         }
 
         /// <summary>
-        /// The marker .25 strips from a view's URL before it puts the connection's base URL in front: on-premises
+        /// The marker .ListViews strips from a view's URL before it puts the connection's base URL in front: on-premises
         /// servers give views by absolute URL, so the marker is the connection's base URL; online lists answer the
         /// online platform name (their view URLs are server-relative already).
         /// </summary>
@@ -64,10 +64,10 @@ namespace Pelvera.XPlica.Exporting
         /// <summary>The offset of the list's time zone in minutes (as CurrentTimeOffset), added to its UTC dates.</summary>
         public static int GetTimeZoneOffset(this IXPlicaList list) => list.List.TimeZone;
 
-        /// <summary>Whether the list's items need approval (.20 starts each file as a draft there).</summary>
+        /// <summary>Whether the list's items need approval (.FileImportSetup starts each file as a draft there).</summary>
         public static bool DoesSupportContentApproval(this IXPlicaList list) => list.List.EnableModeration;
 
-        /// <summary>The list's URL, as .52 matches a user's list template mapping by the source list's URL.</summary>
+        /// <summary>The list's URL, as .TemplatesAndNavigation matches a user's list template mapping by the source list's URL.</summary>
         public static string GetJustURL(this IXPlicaList list) => list.List.AbsoluteUrl;
 
         /// <summary>The name of the list's template among its web's list templates; empty when the web lists none of that number.</summary>
@@ -81,17 +81,17 @@ namespace Pelvera.XPlica.Exporting
             return string.Empty;
         }
 
-        /// <summary>The server family of the list's web (.46 picks how content types are created by it).</summary>
+        /// <summary>The server family of the list's web (.CreateContentTypes picks how content types are created by it).</summary>
         public static SPVersionFamily VersionFamily(this IXPlicaList list) => list.List.ParentWeb.Version.Family;
 
         /// <summary>The list's URL, the base URL of the report rows (as GetTargetAbsoluteURL).</summary>
         public static string GetRawBaseURL(this IXPlicaList list) => list.List.AbsoluteUrl;
 
-        /// <summary>The URL of the list's web, where .53 opens its client context.</summary>
+        /// <summary>The URL of the list's web, where .PauseWorkflows opens its client context.</summary>
         public static string GetServerControlDetails(this IXPlicaList list) => list.List.ParentWeb.Url;
 
         /// <summary>
-        /// Creates the content type on the list's web and associates it with the list (.46); returns the server's error
+        /// Creates the content type on the list's web and associates it with the list (.CreateContentTypes); returns the server's error
         /// text, empty when both succeeded.
         /// </summary>
         public static string CreateContentType(this IXPlicaList list, SPContentType contentType, ref string remarks)
@@ -103,30 +103,30 @@ namespace Pelvera.XPlica.Exporting
         }
 
         /// <summary>
-        /// The list's base type (1 for a document library, whose files take a column's default as RPC text: .23 hands
+        /// The list's base type (1 for a document library, whose files take a column's default as RPC text: .CreateSiteAndFolders hands
         /// AddFileMetadata the second value the field builds then, the compiled value otherwise).
         /// </summary>
         public static int GetFileFolderObjectType(this IXPlicaList list) => list.List.BaseType;
 
-        /// <summary>The id the view log rows give as the source item: the list's own id (as .18 and .56 log lists).</summary>
+        /// <summary>The id the view log rows give as the source item: the list's own id (as .ProcessList and .ListsAndMetadataFiles log lists).</summary>
         public static Guid GetItemId(this IXPlicaList list) => list.List.ID;
 
         /// <summary>
-        /// Whether the list takes document versions by itself (.4: otherwise the remark tells the user to enable
+        /// Whether the list takes document versions by itself (.ExportListItem: otherwise the remark tells the user to enable
         /// versioning in the destination list's settings).
         /// </summary>
         public static bool IsMigratableListType(this IXPlicaList list) => list.List.EnableVersioning;
 
-        /// <summary>Whether the list is a document library, and the address of its site collection (.41 opens its client context there).</summary>
+        /// <summary>Whether the list is a document library, and the address of its site collection (.UpdateSystemData opens its client context there).</summary>
         public static (bool isDocumentLibrary, string spReport) RetrieveDocumentLibraryInfo(this IXPlicaList list) => (list.IsDocumentLibrary(), list.GetSite().GetSharepointUrl());
-        /// <summary>Whether the list has content approval (moderation) on (.41).</summary>
+        /// <summary>Whether the list has content approval (moderation) on (.UpdateSystemData).</summary>
         public static bool HasModerationAndIsFolder(this IXPlicaList list) => list.HasApprovalFeature();
         public static bool RetrieveContentApprovalStatus(this IXPlicaList list) => list.IsContentApprovalEnabled();
 
-        /// <summary>Whether the list is in its site collection's top web (.36 sets survey users only there).</summary>
+        /// <summary>Whether the list is in its site collection's top web (.SystemDatesAndUsers sets survey users only there).</summary>
         public static bool IsRoot(this IXPlicaList list) => list.IsInRootWeb();
 
-        /// <summary>Hands each content type of the list to the handler, which creates and associates those the target lacks (.18).</summary>
+        /// <summary>Hands each content type of the list to the handler, which creates and associates those the target lacks (.ProcessList).</summary>
         public static void SetRequestCompleteDelegation(this IXPlicaList list, ProcessManagement.IContentTypeRequestHandler handler)
         {
             foreach (SPContentType contentType in list.List.ContentTypes)
@@ -135,7 +135,7 @@ namespace Pelvera.XPlica.Exporting
             }
         }
 
-        /// <summary>Adds a page or link file of the source web to the root folder of this list (.15), from its content stream.</summary>
+        /// <summary>Adds a page or link file of the source web to the root folder of this list (.ExportFolder), from its content stream.</summary>
         public static string MigrateLinkFiles(this IXPlicaList list, IXPlicaList sourceList, string fileName, Stream content)
         {
             SPFile file = list.List.GetFastFile(fileName, list.List.ServerRelativeUrl.TrimEnd('/') + "/" + fileName);

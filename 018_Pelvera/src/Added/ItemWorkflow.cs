@@ -1,8 +1,8 @@
 // A list item's SharePoint 2007/2010 workflows (missing from the first commit): the running instances and the associations
 // a migrated item keeps, which the runner restarts on the destination item once its list is done. The main version's
-// partials name the one class by other versions' names (.10 ISPAssociation, .13 XWorkflowInstance, .14 SOMWorkflowInstance,
-// .15 SPWorkflowInstanceManager, .18 WorkflowInstance and Workflow, .55 AssociationRuleItem: aliases in the project file and
-// in .18); they queue an item's instances in TaskRunnerCore._workflowInstances (.10, .13, .14, .15), and .18 starts, for each
+// partials name the one class by other versions' names (.WriteFile ISPAssociation, .FolderItemsAndAttachments XWorkflowInstance, .WriteListItem SOMWorkflowInstance,
+// .ExportFolder SPWorkflowInstanceManager, .ProcessList WorkflowInstance and Workflow, .RunTask AssociationRuleItem: aliases in the project file and
+// in .ProcessList); they queue an item's instances in TaskRunnerCore._workflowInstances (.WriteFile, .FolderItemsAndAttachments, .WriteListItem, .ExportFolder), and .ProcessList starts, for each
 // running instance, the item's association of the same id with its association data (Workflow.StartWorkflow).
 // Read and started through part 032's Workflow web service proxy (_vti_bin/workflow.asmx: GetWorkflowDataForItem,
 // StartWorkflow) with the item's web's request manager and credentials.
@@ -81,7 +81,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// Starts the item's association of the given name with the given association data (.18, on the destination item).
+        /// Starts the item's association of the given name with the given association data (.ProcessList, on the destination item).
         /// False when the item has no association of that name.
         /// </summary>
         public static bool StartWorkflow(SPListItem item, string associationName, XmlNode data)
@@ -151,12 +151,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     {
         extension(SPListItem item)
         {
-            /// <summary>The item's workflow instances (.13, .15).</summary>
+            /// <summary>The item's workflow instances (.FolderItemsAndAttachments, .ExportFolder).</summary>
             public List<ItemWorkflow> WorkflowInstances => ItemWorkflow.InstancesOf(item);
-            /// <summary>The item's workflow instances (.10 queues them as the destination item's workflows to restart).</summary>
+            /// <summary>The item's workflow instances (.WriteFile queues them as the destination item's workflows to restart).</summary>
             public List<ItemWorkflow> WorkflowAssociations => ItemWorkflow.InstancesOf(item);
             public List<ItemWorkflow> GetWorkflowInstances() => ItemWorkflow.InstancesOf(item);
-            /// <summary>The associations the item can be started with (.18, on the destination item).</summary>
+            /// <summary>The associations the item can be started with (.ProcessList, on the destination item).</summary>
             public List<ItemWorkflow> GetAssociations() => ItemWorkflow.AssociationsOf(item);
         }
     }

@@ -1,6 +1,6 @@
-// The fields, constructor and Dispose of ListDetailsCache (.4, the main version's list cache), which no file of the first
-// commit holds: typed from their uses in .4 and from the one call that creates the cache (TaskRunnerCore.56). The
-// constructor loads the task's column mapping and runs the associations .4 holds, in the order its comments give
+// The fields, constructor and Dispose of ListDetailsCache (.DestinationFields, the main version's list cache), which no file of the first
+// commit holds: typed from their uses in .DestinationFields and from the one call that creates the cache (TaskRunnerCore.ListsAndMetadataFiles). The
+// constructor loads the task's column mapping and runs the associations .DestinationFields holds, in the order its comments give
 // (taxonomy hidden-note fields, fixed-value fields, then the external source columns).
 using System;
 using System.Collections.Generic;
@@ -42,7 +42,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private Dictionary<string, ContentTypeSource> _usedContentTypes = new Dictionary<string, ContentTypeSource>();
         private List<IContentTypeField> _localLookupCachingFields = new List<IContentTypeField>();
         private List<IContentTypeField> _taxonomyHiddenNoteFields = new List<IContentTypeField>();
-        // Cleared where the destination structure the migration needs could not be made (.7's IsSourceStructureCreated).
+        // Cleared where the destination structure the migration needs could not be made (.SpecialFields's IsSourceStructureCreated).
         private bool _canProceedMigration = true;
         private Dictionary<ISourceList, IContentTypeField> _listWithLookupColumns = new Dictionary<ISourceList, IContentTypeField>();
         private Dictionary<IContentTypeField, StringCollection> _defaultChoiceFields = new Dictionary<IContentTypeField, StringCollection>();

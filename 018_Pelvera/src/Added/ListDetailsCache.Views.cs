@@ -1,5 +1,5 @@
-// The views of the lists the list cache (ListDetailsCache) compares, as its views half (ListDetailsCache.6's
-// AssociateSourceListViews, .7's view lists and GetAssociateDestinationView) and .25 (MigrateListViews: CreateListViews,
+// The views of the lists the list cache (ListDetailsCache) compares, as its views half (ListDetailsCache.SourceListViews's
+// AssociateSourceListViews, .SpecialFields's view lists and GetAssociateDestinationView) and .ListViews (MigrateListViews: CreateListViews,
 // UpdateListViews, which reads them as ListDetailsCache.FilePathInformation) name them: 032's SPView under the names that
 // half reads (SharePointListView, View), the run's lists' views (SharePointViews, Views) and the destination list making
 // the counterpart of a view (GetRelatedListCache().GetDestinationList(view)). Missing from the first commit; each member
@@ -31,7 +31,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>Brings this (destination) view to the source view's definition.</summary>
             public void CopyFrom(FilePathInformation source) => View.Update(source.View);
 
-            // The view's own properties under the names the views half (.6, .7) reads.
+            // The view's own properties under the names the views half (.SourceListViews, .SpecialFields) reads.
             public string Title => View.Title;
             public Guid Id => View.ID;
             public string DefaultViewUrl => View.Url;
@@ -56,7 +56,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public FilePathInformation GetByViewId(Guid id) => Find(view => view.Id == id);
         }
 
-        // The view lists the views half fills (.6) and hands out (.7).
+        // The view lists the views half fills (.SourceListViews) and hands out (.SpecialFields).
         private readonly List<FilePathInformation> _destinationListCreateViews = new List<FilePathInformation>();
         private readonly List<FilePathInformation> _destinationListOverwriteViews = new List<FilePathInformation>();
         private readonly Dictionary<FilePathInformation, FilePathInformation> _destinationListUpdateViews = new Dictionary<FilePathInformation, FilePathInformation>();
@@ -105,7 +105,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public string ParentWebUrl => list.ParentWeb.Url;
         }
 
-        /// <summary>The view of the list whose id is the given one (.7 pairs a source view with the destination view made
+        /// <summary>The view of the list whose id is the given one (.SpecialFields pairs a source view with the destination view made
         /// under its id); null where the list has none.</summary>
         public static ListDetailsCache.FilePathInformation GetViewByInternalName(this SPViewCollection views, Guid id) => views.HasView(id) ? new ListDetailsCache.FilePathInformation(views[id]) : null;
 

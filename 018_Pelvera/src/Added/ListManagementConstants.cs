@@ -243,7 +243,7 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement15
         public const string TaskNameVariable = nameof(TaskNameVariable);
         public const string TaskProcessXML = nameof(TaskProcessXML);
         public const string UnExpectedErrorLog = nameof(UnExpectedErrorLog);
-        // The URL separator, as a string and as the characters .2 trims off a web URL (their names give their value).
+        // The URL separator, as a string and as the characters .ExportWeb trims off a web URL (their names give their value).
         public const string UrlSeparatorCharacter = "/";
         public static readonly char[] UrlSepratorCharacterArray = { '/' };
         public const string Value = nameof(Value);

@@ -1,11 +1,11 @@
 // Where the engine's TaskRunnerCore partials hand one model's object where the other's is taken (032's field and list
 // against RemoteObjectModel's field and list, a list id as text where the web takes a Guid): overloads that take the
-// caller's model and hand on to the existing member. Missing from the first commit. Callers: .12 (GetListById with the
-// id that workflow XML holds as text), .37, .38 (the list cache's system field table read into 032's SPField), .30 (an
-// item's field set by its internal name, as TaskRunnerCore.SPBuiltInFieldId names it), .11 (a workflow file of the list
-// fetched by name and URL), .6 (a source user's id on the destination web), .10 (a version read through a protocol, a
-// check-in that reports whether it was done), .28 (a role assignment's member id as text), .61 (the folders and items a client-object-model server hands as field values), .17, .18,
-// .44, .47, .54 (the client library's web of the same site).
+// caller's model and hand on to the existing member. Missing from the first commit. Callers: .WorkflowFileRewrite (GetListById with the
+// id that workflow XML holds as text), .SystemUserMapping, .ContentTypeAndComments (the list cache's system field table read into 032's SPField), .CreateNewItem (an
+// item's field set by its internal name, as TaskRunnerCore.SPBuiltInFieldId names it), .WorkflowConfigFiles (a workflow file of the list
+// fetched by name and URL), .ObjectPermissions (a source user's id on the destination web), .WriteFile (a version read through a protocol, a
+// check-in that reports whether it was done), .AssignPermissions (a role assignment's member id as text), .ExportControllers (the folders and items a client-object-model server hands as field values), .EnumerateList, .ProcessList,
+// .ExportProcess, .AssociateWorkflows, .PrepareExport (the client library's web of the same site).
 using System;
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
@@ -38,21 +38,21 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             => list.List.GetFastItem(LastSegment(itemUrl), itemUrl, fieldValuesText, fieldValues, id);
 
         /// <summary>The id the destination web knows the user or group by (its login in loginName), or the marker the web's
-        /// lookup answers for a principal it can't place: the web's QueryUserID, for the list's web (.6).</summary>
+        /// lookup answers for a principal it can't place: the web's QueryUserID, for the list's web (.ObjectPermissions).</summary>
         public static string GetLogin(this IXPlicaList list, string user, UserIDQueryType queryType, ref string loginName)
             => list.List.ParentWeb.QueryUserID(user, queryType, ref loginName);
 
         /// <summary>The version's content through that protocol (the version is read as its file's other reads are).</summary>
         public static System.IO.Stream ReadFile(this SPFileVersion version, Enum protocol) => version.OpenBinary();
 
-        /// <summary>Checks the file in with the comment; checkedIn tells whether the check-in was done (.10).</summary>
+        /// <summary>Checks the file in with the comment; checkedIn tells whether the check-in was done (.WriteFile).</summary>
         public static bool CheckIn(this SPFile file, string comment, ref bool checkedIn)
         {
             checkedIn = file.CheckIn(comment);
             return checkedIn;
         }
 
-        /// <summary>The login name of the web's user or group with that id, the id given as text (.28's role assignment).</summary>
+        /// <summary>The login name of the web's user or group with that id, the id given as text (.AssignPermissions's role assignment).</summary>
         public static string ZGeodZ(this SPWeb web, string memberId) => web.QueryUserName(memberId);
 
         private static string LastSegment(string url) => url == null ? string.Empty : url.Substring(url.TrimEnd('/').LastIndexOf('/') + 1);

@@ -223,7 +223,7 @@ namespace Pelvera.XPlica.Services12 { }
 namespace Pelvera.XPlica.Support.OutputManagement { }
 namespace Pelvera.XPlica.Versions { }
 namespace Pelvera.XPlica.XPlicaCommon { }
-// The cloud edition's namespaces of the same engine (TaskRunnerCore.62 imports them beside this edition's own).
+// The cloud edition's namespaces of the same engine (TaskRunnerCore.NestedTypes imports them beside this edition's own).
 namespace WF.RaltaTix.Cloud.Exporting { }
 namespace WF.RaltaTix.Cloud.Exporting.Source { }
 namespace WF.RaltaTix.Cloud.Exporting.Destination { }
@@ -236,7 +236,7 @@ namespace Pelvera.XPlica.Exporting.XPlicaListAdministration15 { }
 namespace Pelvera.XPlica.Exporting.RuleManagement { }
 // Namespaces of other products of the maker and of other editions that the main version's TaskRunnerCore partials import
 // (Pelvera.Common, Pelvera.DMS.*, Pelvera.Import, Pelvera.SOM, DMS, ...) and that no file of the program declares, and the
-// namespaces their unused aliases name (.4 LogStatus, .14 SPS/SPSRE/TVT, .38 QueryCamlType, .49 RemotingCLT). Empty
+// namespaces their unused aliases name (.ExportListItem LogStatus, .WriteListItem SPS/SPSRE/TVT, .ContentTypeAndComments QueryCamlType, .WorkflowDefinitions2013 RemotingCLT). Empty
 // namespaces are not emitted, so the assemblies that reference this one (010, 039, 042) don't see them.
 namespace Pelvera.Common.Account { }
 namespace Pelvera.Common.ActiveDirectory { }
@@ -341,19 +341,19 @@ namespace Pelvera.XPlica.Exporting.Model.SPStoreTypes.RemoteEndpointSettings { }
 namespace Pelvera.XPlica.Xml { }
 namespace Pelvera.Xplica.SharePoint.Audiences { }
 namespace Pelvera.Xplica.SharePoint.WorkflowManagement { }
-// Namespaces TaskRunnerCore.20 imports (portal controls, the engine's client and controls of another edition).
+// Namespaces TaskRunnerCore.FileImportSetup imports (portal controls, the engine's client and controls of another edition).
 namespace Pelvera.Net.SharePoint.Portal.Controls { }
 namespace Pelvera.XPlica.Exporting.Client { }
 namespace Pelvera.XPlica.Exporting.Controls { }
-// Namespaces the workflow and content-type partials import (.48 Pelvera.DMS.Contracts, .51 Pelvera.Utils and its unused
-// alias ServicesLogging = Pelvera.SharePoint.Remoting.Logging, .46 Pelvera.Windows.UI).
+// Namespaces the workflow and content-type partials import (.AssociateWorkflows2013 Pelvera.DMS.Contracts, .ListWorkflows Pelvera.Utils and its unused
+// alias ServicesLogging = Pelvera.SharePoint.Remoting.Logging, .CreateContentTypes Pelvera.Windows.UI).
 namespace Pelvera.DMS.Contracts { }
 namespace Pelvera.Utils { }
 namespace Pelvera.SharePoint.Remoting.Logging { }
 namespace Pelvera.Windows.UI { }
 // WorkSpaceDetails.cs (a plain data holder) imports another edition's viewer and analysis namespaces; it uses no type
 // from them. (Its imports of that edition's CSOM wrapper point at the client library, its Field/List/View/Version
-// aliases at 032's model: a Pelvera.CSOM namespace would hide .28's CSOM alias.)
+// aliases at 032's model: a Pelvera.CSOM namespace would hide .AssignPermissions's CSOM alias.)
 namespace Pelvera.Office.DocumentViewer.FolderExplorer { }
 namespace Pelvera.XPlica.Exporting.Analysis { }
 namespace XPlicaListManagement15 { }
@@ -366,7 +366,7 @@ namespace Pelvera.SharePoint.Remoting.DMS { }
 namespace Pelvera.SharePoint.Remoting.Console { }
 namespace Pelvera.SharePoint.Share { }
 namespace Pelvera.SharePoint.ContentObjectModel { }
-// MetadataImporter.7 (built as TaskRunnerCore's list permission and role steps) imports the renamed copy's client, sign-in
+// MetadataImporter.ListPermissions (built as TaskRunnerCore's list permission and role steps) imports the renamed copy's client, sign-in
 // and role model namespaces; its role and member types are 032's (PermissionEntry, PrincipalMember: csproj aliases).
 namespace Pelvera.XPlica.Client { }
 namespace AuthModels { }

@@ -1,5 +1,5 @@
 // The navigation (quick launch and top link bar) nodes that the runner copies from a source web to its destination
-// (TaskRunnerCore.2 and .44), missing from the first commit. The runner keeps the nodes as 032's NavigationNodes (read as
+// (TaskRunnerCore.ExportWeb and .ExportProcess), missing from the first commit. The runner keeps the nodes as 032's NavigationNodes (read as
 // NavigationNode, see the csproj); the server-service client hands them over as the service's node type below.
 using System;
 using Pelvera.XPlica.Exporting.XPlicaListManagement12;
@@ -8,7 +8,7 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
 {
     /// <summary>
     /// A navigation node as the server service (SPMetadataUpdaterService) would return it: title, URL, menu order and the
-    /// child nodes (one level), read by TaskRunnerCore.2 and .44.
+    /// child nodes (one level), read by TaskRunnerCore.ExportWeb and .ExportProcess.
     /// </summary>
     [Serializable]
     public class NavigationNodes
@@ -26,14 +26,14 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
 namespace Pelvera.XPlica.Exporting.SOM
 {
     /// <summary>
-    /// The quick launch and top link bar reads the runner asks the server-service client for (TaskRunnerCore.2 for an online
-    /// source, .44 for the web it migrates).
+    /// The quick launch and top link bar reads the runner asks the server-service client for (TaskRunnerCore.ExportWeb for an online
+    /// source, .ExportProcess for the web it migrates).
     /// </summary>
     public static class SPMetadataRemoteUpdaterNavigation
     {
         // No operation of the server service (parts 036/037) reads a web's navigation, so the client knows no nodes: the
         // runner then stores no tree for the destination and leaves its navigation as it is. The web is named by its id
-        // (.2) or its server-relative URL (.44).
+        // (.ExportWeb) or its server-relative URL (.ExportProcess).
         public static NavigationNodes[] GetQuickLinks(this SPMetadataRemoteUpdater updater, object web, string webUrl)
         {
             return new NavigationNodes[0];

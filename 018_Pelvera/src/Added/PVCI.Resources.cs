@@ -1,4 +1,4 @@
-// Placeholder string table (missing from the first commit): TaskRunnerCore.9 (the reference-column and attachment steps the
+// Placeholder string table (missing from the first commit): TaskRunnerCore.ReferenceColumns (the reference-column and attachment steps the
 // main version calls: MigrateAttachments, PrepareReferenceSettings, GetReferenceValue, GetLastMigratedVersion, ...) logs
 // through the resource table PVCI.Properties.Resources, which no part holds. Each entry returns its own name (see
 // /work/shared/BUILD.md, hidden strings and missing resources).

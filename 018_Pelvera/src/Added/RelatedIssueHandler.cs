@@ -1,7 +1,7 @@
 // One issue of an issue-tracking list whose related issues are linked after the items are migrated (missing from the
-// first commit). The runner records one per migrated issue (TaskRunnerCore.14, .61's ItemExportHandler through
-// SetNonCurrentItems, .54) and, at the end of the run, writes into each target issue the titles of the other issues
-// that share its related id (.18, .44). With it, the two lists the runner keeps them in.
+// first commit). The runner records one per migrated issue (TaskRunnerCore.WriteListItem, .ExportControllers's ItemExportHandler through
+// SetNonCurrentItems, .PrepareExport) and, at the end of the run, writes into each target issue the titles of the other issues
+// that share its related id (.ProcessList, .ExportProcess). With it, the two lists the runner keeps them in.
 using System.Collections.Generic;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement

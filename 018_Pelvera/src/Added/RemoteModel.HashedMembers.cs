@@ -3,7 +3,7 @@
 // content-type update partial (TaskRunnerCore_CoUpU) reads them by: missing from the first commit. Each is named for
 // what its callers do with it and hands on to the 032 member that does it (RemoteObjectModel already gives the same
 // hashed names to its field's names, e.g. d6vDpZ, and to the list's URL, __na125081a0ea7a5c88b26f709). Also the field's
-// key, log name and destination type as TaskRunnerCore.Export and .59 read them, and its value forms for .23 and .34.
+// key, log name and destination type as TaskRunnerCore.Export and .MetadataRuleRows read them, and its value forms for .CreateSiteAndFolders and .SpecificValues.
 using System;
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
@@ -53,8 +53,8 @@ namespace Pelvera.XPlica.Exporting
         public static string BAdatZ(this ListField field, string value, ref string compiledValue, ref string compiledText, bool flag)
             => field.Field.GetCompiledValue(value, ref compiledValue, ref compiledText);
 
-        // The field's value for a column default (.23: the compiled value and its RPC text) and a value of an old
-        // (2003) server in the form the field stores it (.34), both by 032's GetCompiledValue.
+        // The field's value for a column default (.CreateSiteAndFolders: the compiled value and its RPC text) and a value of an old
+        // (2003) server in the form the field stores it (.SpecificValues), both by 032's GetCompiledValue.
         public static string BuildSPMetadataHandlerSettings(this ListField field, string value, ref string compiledValue, ref string compiledText, bool flag)
             => field.Field.GetCompiledValue(value, ref compiledValue, ref compiledText);
         public static string NormalizeValue(this ListField field, string value)
@@ -66,7 +66,7 @@ namespace Pelvera.XPlica.Exporting
         }
 
         // The field's key and name in the export's per-version metadata (TaskRunnerCore.Export): its internal name, and
-        // the name the error log gives it; and the type it has at the destination (.59), which the migration creates
+        // the name the error log gives it; and the type it has at the destination (.MetadataRuleRows), which the migration creates
         // the column with: its own type.
         public static string GetKey(this ListField field) => field.Field.InternalName;
         /// <summary>The field's list (.Export tests its template number).</summary>

@@ -1,6 +1,6 @@
 // The contracts of the engine's request handlers (missing from the first commit), written from the handlers that
-// TaskRunnerCore.cs and .61 nest in the runner and from the calls that hand them to the request manager (.2, .13, .15-.18,
-// .26, .5, .6). Where a handler answers the same callbacks as one of 032's request contracts, its contract extends that
+// TaskRunnerCore.cs and .ExportControllers nest in the runner and from the calls that hand them to the request manager (.ExportWeb, .FolderItemsAndAttachments, .ExportFolder, .MigrateList, .EnumerateList, .ProcessList,
+// .MigratePermissions, .ItemPermissions, .ObjectPermissions). Where a handler answers the same callbacks as one of 032's request contracts, its contract extends that
 // one, so the handler can be handed to 032's HttpRequestManager as it is.
 using System.Threading;
 using Microsoft.SharePoint.Client;
@@ -91,7 +91,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         bool CanProceed { get; }
     }
 
-    /// <summary>Hands each collected item to the export handler (the default or the safe CAML controller, .61).</summary>
+    /// <summary>Hands each collected item to the export handler (the default or the safe CAML controller, .ExportControllers).</summary>
     public interface IExportController
     {
         void OnExport(ItemResult itemResult);

@@ -1,4 +1,4 @@
-// What the engine's request handlers (TaskRunnerCore.cs's inventory, area, web and item handlers, .61's folder and item
+// What the engine's request handlers (TaskRunnerCore.cs's inventory, area, web and item handlers, .ExportControllers's folder and item
 // export handlers) read of 032's request results under their names (missing from the first commit): the project file
 // joins their argument types (InventoryCollectCompleteArg, ItemResult, ...) onto 032's request results.
 using System.Collections.Generic;
@@ -36,7 +36,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         {
             /// <summary>The item's row as the Lists web service returns it (on-premises servers).</summary>
             public XmlElement XmlNode => result.ListItemNode;
-            // .61 reads the next three as the hashed version named them: the folder handler skips the results for which
+            // .ExportControllers reads the next three as the hashed version named them: the folder handler skips the results for which
             // HasAttachment is false and the item handler refuses them as "item folder", then hands them to ExportFolder,
             // whose source path argument is ContentBytes: so they are the result's folder flag and its server-relative URL.
             public bool HasAttachment => result.IsFolder;

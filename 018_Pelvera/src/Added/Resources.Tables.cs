@@ -1,5 +1,5 @@
-// The two string tables the main version's TaskRunnerCore partials read inside the engine's resources (.8: the document
-// template names, conflict options and action texts, also in switch cases; .30: the log and status texts), missing from
+// The two string tables the main version's TaskRunnerCore partials read inside the engine's resources (.CreateList: the document
+// template names, conflict options and action texts, also in switch cases; .CreateNewItem: the log and status texts), missing from
 // the first commit. Placeholders holding their own name, as the engine's other tables.
 namespace Pelvera.XPlica.Exporting.Properties
 {

@@ -1,6 +1,6 @@
-// The content type's schema as TaskRunnerCore.46 reads it (missing from the first commit): the raw attributes of the
+// The content type's schema as TaskRunnerCore.CreateContentTypes reads it (missing from the first commit): the raw attributes of the
 // ContentType element the server returned (its Scope, Group, Description and ID, empty where the server sent none), the
-// element itself, whose children (the field references) .46 walks, and the parent content type. They hand on to what
+// element itself, whose children (the field references) .CreateContentTypes walks, and the parent content type. They hand on to what
 // part 032's SPContentType already holds (its Xml and Parent).
 using System.Xml;
 using Pelvera.SharePoint.Remoting;

@@ -1,7 +1,7 @@
 // 032's field (SPField), field collection and content type, and RemoteObjectModel's field of a list, under the names
-// the main version's TaskRunnerCore partials and CAMLSettings read them by (.17-.19 and .32/.33 set and compile metadata
-// values, .23/.35-.37/.59 read columns by their internal names, .38 checks required fields, .45 walks content type
-// hierarchies, .56 copies list field settings, .26/.57 look fields up). Missing from the first commit; each member hands
+// the main version's TaskRunnerCore partials and CAMLSettings read them by (.EnumerateList, .ProcessList, .BusinessDataValues and .MetadataValues/.ColumnValues set and compile metadata
+// values, .CreateSiteAndFolders/.SystemDates, .SystemDatesAndUsers, .SystemUserMapping/.MetadataRuleRows read columns by their internal names, .ContentTypeAndComments checks required fields, .InventoryProcess walks content type
+// hierarchies, .ListsAndMetadataFiles copies list field settings, .MigratePermissions/.UserColumnRules look fields up). Missing from the first commit; each member hands
 // on to what those classes already hold (the content type's web ids are in 032's SPContentType.Runner.vb).
 using System;
 using System.Collections.Generic;
@@ -22,9 +22,9 @@ namespace Pelvera.XPlica.Exporting
             public bool IsPercentType => spField.Percentage;
             /// <summary>The name a reference column is addressed by (its internal name).</summary>
             public string ReferenceName => spField.InternalName;
-            /// <summary>The name .41 records a date value's kind under (the internal name its value is set under).</summary>
+            /// <summary>The name .UpdateSystemData records a date value's kind under (the internal name its value is set under).</summary>
             public string Name => spField.InternalName;
-            /// <summary>The field's internal name, as the RPC property tables are keyed (.37).</summary>
+            /// <summary>The field's internal name, as the RPC property tables are keyed (.SystemUserMapping).</summary>
             public string FieldName => spField.InternalName;
             /// <summary>The id of a taxonomy field's hidden note field (empty when it has none).</summary>
             public Guid TaxonomyHiddenFieldID => Guid.TryParse(spField.TaxonomyHiddenNoteFieldID, out Guid id) ? id : Guid.Empty;
@@ -67,7 +67,7 @@ namespace Pelvera.XPlica.Exporting
         public static string GetName(this SPField field) => field.InternalName;
         /// <summary>The field's title, else the id of the source it came from.</summary>
         public static string GetTitleOrSource(this SPField field) => string.IsNullOrEmpty(field.Title) ? field.SourceID : field.Title;
-        /// <summary>The field's schema element, whose attributes .56 compares and copies.</summary>
+        /// <summary>The field's schema element, whose attributes .ListsAndMetadataFiles compares and copies.</summary>
         public static XmlElement GetResultantXml(this SPField field) => field.FieldNode;
         public static void AddXmlAttribute(this SPField field, string name, string value) => field.FieldNode.SetAttribute(name, value);
         /// <summary>Writes the field's changed schema to the server.</summary>
@@ -105,7 +105,7 @@ namespace Pelvera.XPlica.Exporting
             /// <summary>The regional settings the field's values are read with: its list's locale, calendar and time zone.</summary>
             public SPList RegionalSettings => remoteField.Field.ParentList;
             // The field's internal name, as the RPC property tables are keyed (RpcText.GetRpcInternalName) and the
-            // messages and rule rows name it (.23, .35, .36, .59).
+            // messages and rule rows name it (.CreateSiteAndFolders, .SystemDates, .SystemDatesAndUsers, .MetadataRuleRows).
             public string FieldName => remoteField.Field.InternalName;
             public string RpcName => remoteField.Field.InternalName;
             public string MetadataName => remoteField.Field.DisplayName;
@@ -113,7 +113,7 @@ namespace Pelvera.XPlica.Exporting
             public string FieldType => remoteField.Field.Type;
         }
 
-        // The field as .23 reads a list's column settings.
+        // The field as .CreateSiteAndFolders reads a list's column settings.
         public static bool isRequired(this __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 remoteField) => remoteField.Field.Required;
         /// <summary>The column's header (its display name).</summary>
         public static string ExportSettingsColumnHeader(this __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 remoteField) => remoteField.Field.DisplayName;

@@ -1,7 +1,7 @@
 // The file model (part 032's SPFile) under the names the main version's TaskRunnerCore partials read it by (missing from
-// the first commit): .3, .9, .21, .22, .32, .33, .38, .39, .40, .58, .59 call these on their source and target files
+// the first commit): .ListWebParts, .ReferenceColumns, .ImportFile, .ImportFolderItem, .MetadataValues, .ColumnValues, .ContentTypeAndComments, .PersistMetadata, .PersistSystemData, .IncrementalRules, .MetadataRuleRows call these on their source and target files
 // (XFile, SPFileCore, IContent, DocumentItem, FileEntity, ..., all joined onto SPFile in the project file). Each hands on
-// to what SPFile, its list, web and request managers already do; the versions .4 and .10 export (032's SPFileVersion)
+// to what SPFile, its list, web and request managers already do; the versions .ExportListItem and .WriteFile export (032's SPFileVersion)
 // likewise.
 using System;
 using System.Collections;
@@ -29,7 +29,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>The file's address for the server-service updater (its absolute URL).</summary>
             public string DestinationObjectIntraLink => file.AbsoluteUrl;
             public SPList ParentList => file.ContainingList;
-            /// <summary>The folder the file stands in (.55 exports a single file through it).</summary>
+            /// <summary>The folder the file stands in (.RunTask exports a single file through it).</summary>
             public SPFolder Parent => file.ParentFolder;
             public System.Version MajorMinorVersionUI => file.Version;
             /// <summary>The file's field values (internal name → value).</summary>
@@ -53,7 +53,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>The list item that holds the file's values.</summary>
             public SPListItem ListItem => file.AssociatedItem;
             public Hashtable ContentTypeProperties => file.Properties;
-            /// <summary>The values set on the file for its next update (read, cleared and set again by .10).</summary>
+            /// <summary>The values set on the file for its next update (read, cleared and set again by .WriteFile).</summary>
             public NameValueCollection MetaInfo => file.Metadata;
             public bool HasUniqueRoleAssignments
             {
@@ -74,7 +74,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public System.Version GetListFileVersion() => file.Version;
             public bool GetListFileInfoExists() => file.Exists;
             public bool HasFileXmlNode() => file.FileXMLNode != null;
-            /// <summary>The page that the web-part edit left checked out (.2 checks it in again).</summary>
+            /// <summary>The page that the web-part edit left checked out (.ExportWeb checks it in again).</summary>
             public bool IsNeedToCheckOutPage() => file.IsCheckedOut;
             /// <summary>System metadata (authors, times) can be written on a file that stands on the server.</summary>
             public bool IsAbleToMigrateFileAndFolderMetaData() => file.Exists;
@@ -99,7 +99,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public SPWeb GetWeb() => file.ParentWeb;
             public System.Version GetVersion() => file.Version;
             public Hashtable GetPropertyBag() => file.Properties;
-            /// <summary>The file's type (extension), which .3 compares with the publishing pages' type.</summary>
+            /// <summary>The file's type (extension), which .ListWebParts compares with the publishing pages' type.</summary>
             public string GetPublishing() => file.FileType;
             public bool GetVersionEnabled() => file.ContainingList.EnableVersioning;
             public bool IsCheckInEnabled() => file.ContainingList.RequireCheckOut;
@@ -118,13 +118,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public object SetDateTimeKind(string internalName, DateTimeKind kind) => file.SetDateTimeList(internalName, kind);
             public object ChangeToDateTimeKind(string internalName, DateTimeKind kind) => file.SetDateTimeList(internalName, kind);
 
-            /// <summary>A user field of the file (.33): its value is set through SetFieldValue like any other, so nothing is
+            /// <summary>A user field of the file (.ColumnValues): its value is set through SetFieldValue like any other, so nothing is
             /// left to register here.</summary>
             public void RegisterUserField(string internalName)
             {
             }
 
-            /// <summary>Removes the file from the drop-off library once it was routed to its target library (.21).</summary>
+            /// <summary>Removes the file from the drop-off library once it was routed to its target library (.ImportFile).</summary>
             public bool Cleanup() => file.Delete();
 
             /// <summary>The file's content.</summary>
@@ -169,7 +169,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 return uploaded;
             }
 
-            /// <summary>Uploads the content and checks the file in (.11's workflow files).</summary>
+            /// <summary>Uploads the content and checks the file in (.WorkflowConfigFiles's workflow files).</summary>
             public bool CheckInListFile(Stream content, string comment, bool checkOut, bool refillMetadata)
                 => file.UploadFile(content, true, comment, checkOut, refillMetadata);
 
@@ -188,7 +188,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 return uploaded;
             }
 
-            /// <summary>Saves the content and checks the file in, published where asked (.12's pages on servers other than
+            /// <summary>Saves the content and checks the file in, published where asked (.WorkflowFileRewrite's pages on servers other than
             /// Online; SPFile's own SaveBinary takes no publish flag).</summary>
             public bool SaveBinary(Stream content, bool publish, string comment, bool checkOut, bool refillMetadata)
                 => file.CheckInListFile(content, publish, comment, checkOut, refillMetadata);
@@ -223,13 +223,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 return false;
             }
         }
-            // A version of a file (032's SPFileVersion), as .4 and .10 read the versions they export.
+            // A version of a file (032's SPFileVersion), as .ExportListItem and .WriteFile read the versions they export.
         extension(SPFileVersion version)
         {
             public SPFile ParentFile => version.File;
             public System.Version Version => version.ID;
             public System.Version VersionID => version.ID;
-            /// <summary>The time of the version (.4 hands it to CanExportFile as the version's date).</summary>
+            /// <summary>The time of the version (.ExportListItem hands it to CanExportFile as the version's date).</summary>
             public DateTime VersionLabel => version.Created;
             public DateTime TimeLastModified => version.Created;
             /// <summary>The version's author, who is also the one who last changed the file in it.</summary>

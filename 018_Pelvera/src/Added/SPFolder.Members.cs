@@ -1,8 +1,8 @@
 // The folder model (part 032's SPFolder) under the names the main version's TaskRunnerCore partials read it by (missing
-// from the first commit): .10, .13, .14, .15, .16, .22, .23, .24, .31, .33, .35, .38, .40, .58, .59, .61, .63 and the
+// from the first commit): .WriteFile, .FolderItemsAndAttachments, .WriteListItem, .ExportFolder, .MigrateList, .ImportFolderItem, .CreateSiteAndFolders, .FolderImport, .UpdateItems, .ColumnValues, .SystemDates, .ContentTypeAndComments, .PersistSystemData, .IncrementalRules, .MetadataRuleRows, .ExportControllers, .MigrateWeb and the
 // request handlers of TaskRunnerCore.cs call these on their source and target folders (ISPFolder, XFolder, IFolder,
 // RemoteFolder, SourceFolder, ..., all joined onto SPFolder in the project file). Each hands on to what SPFolder, its list
-// and web already do. .47 reads the web URL of a list's URL (a string) the same way.
+// and web already do. .AssociateWorkflows reads the web URL of a list's URL (a string) the same way.
 using System;
 using System.Collections;
 using Pelvera.SharePoint.Remoting;
@@ -12,7 +12,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     internal static class SPFolderMembers
     {
-        /// <summary>The URL of the web a list's URL (a string, .47) lies in: what stands before "/Lists/", or, for a library
+        /// <summary>The URL of the web a list's URL (a string, .AssociateWorkflows) lies in: what stands before "/Lists/", or, for a library
         /// at the web's root, before its last part.</summary>
         public static string GetWebUrl(this string listUrl)
         {
@@ -53,7 +53,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>The folder's values as the web services return them (their RPC names among them).</summary>
             public Hashtable ItemParams => folder.Properties;
             public Hashtable Metadata => folder.Properties;
-            /// <summary>The folder's values of its current version, as .22 hands them to FetchMetadata (its Hashtable of properties).</summary>
+            /// <summary>The folder's values of its current version, as .ImportFolderItem hands them to FetchMetadata (its Hashtable of properties).</summary>
             public Hashtable SPVersionFamily => folder.Properties;
             // The incremental modes' record of earlier runs: see ObjectMigrationStatus (SPListItem.Members.cs).
             public bool FromDateStatus => false;
@@ -102,7 +102,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             /// <summary>... and for a folder still to be created.</summary>
             public string AddDirectoryMetadata(string internalName, string value) => folder.SetMetadataValueIfUnavail(internalName, value);
 
-            /// <summary>A user field of the folder (.33): its value is set through SetFieldValue like any other, so nothing is
+            /// <summary>A user field of the folder (.ColumnValues): its value is set through SetFieldValue like any other, so nothing is
             /// left to register here.</summary>
             public void RegisterUserField(string name)
             {

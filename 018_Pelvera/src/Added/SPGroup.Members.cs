@@ -1,7 +1,7 @@
-// The group migration's model (TaskRunnerCore.26 and .27: CreateUserGroup, UpdateGroup, UpdateUserGroups; missing from the
-// first commit): .27 reads the groups .26 hands it (032's SPGroup, under the name UserGroup) as a group with its roles and
+// The group migration's model (TaskRunnerCore.MigratePermissions and .UserGroups: CreateUserGroup, UpdateGroup, UpdateUserGroups; missing from the
+// first commit): .UserGroups reads the groups .MigratePermissions hands it (032's SPGroup, under the name UserGroup) as a group with its roles and
 // members, and asks the web to find, create, fill and remove groups. The group's roles and members are those of 032's
-// SPUserGroup of the same name on its web (AssociatedRoles, Members), its members 032's SharePointUser (SiteUser in .27).
+// SPUserGroup of the same name on its web (AssociatedRoles, Members), its members 032's SharePointUser (SiteUser in .UserGroups).
 // Creating and changing groups goes through the web's client context (032's SPUserGroupCollection.Add covers only the
 // web-service servers before 2010), with 032's own member and role helpers.
 using System;
@@ -52,7 +52,7 @@ namespace Pelvera.XPlica.Exporting
             public SharePointUserCollection SourceUsersDetails => UserGroupOf(group.Web, group.Name)?.Members ?? new SharePointUserCollection(group.Web);
         }
 
-        // The group's name, id and kind under the names of the other versions' group caches (.29).
+        // The group's name, id and kind under the names of the other versions' group caches (.ListPermissionsCsom).
         public static string getMetaDataValue(this SPGroup group) => group.Name;
         public static int getUserID(this SPGroup group) => group.ID;
         public static SPPrincipalType getUserType(this SPGroup group) => SPPrincipalType.SharePointGroup;
@@ -77,7 +77,7 @@ namespace Pelvera.XPlica.Exporting
             }
         }
 
-        // The permission handlers attached to a web (.26: AddRequest, LoadWithGroups, RemoveRequest).
+        // The permission handlers attached to a web (.MigratePermissions: AddRequest, LoadWithGroups, RemoveRequest).
         private static readonly System.Runtime.CompilerServices.ConditionalWeakTable<SPWeb, List<ProcessManagement.IPermissionsRequestHandler>> _handlers
             = new System.Runtime.CompilerServices.ConditionalWeakTable<SPWeb, List<ProcessManagement.IPermissionsRequestHandler>>();
 
@@ -126,7 +126,7 @@ namespace Pelvera.XPlica.Exporting
             public string AccountName => user.LoginName;
         }
 
-        // The group's role list, under the names .27 changes it by.
+        // The group's role list, under the names .UserGroups changes it by.
         public static void RemoveByRoleName(this SPRoleDefinitionCollection roles, string roleName) => roles.RemoveFromCollection(roleName);
         public static void AddPermission(this SPRoleDefinitionCollection roles, SPRoleDefinition role) => roles.AddToCollection(role);
 

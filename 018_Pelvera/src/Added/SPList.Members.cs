@@ -1,6 +1,6 @@
 // 032's list (SPList) and list query (SPQuery) under the names the main version's TaskRunnerCore partials read them by
-// where they hold them directly (.8's list creation details, .15's folder lists, .30's item lists, .56's list settings,
-// .2/.3's web part lists, TaskRunnerCore.cs's item query). Missing from the first commit; each member hands on to a
+// where they hold them directly (.CreateList's list creation details, .ExportFolder's folder lists, .CreateNewItem's item lists, .ListsAndMetadataFiles's list settings,
+// .ExportWeb/.ListWebParts's web part lists, TaskRunnerCore.cs's item query). Missing from the first commit; each member hands on to a
 // property or method the list or query already has.
 using System;
 using System.Collections.Generic;
@@ -11,7 +11,7 @@ namespace Pelvera.XPlica.Exporting
 {
     internal static class SPListMembers
     {
-        /// <summary>The title of a list of the client object model (.12 maps list ids between webs by it).</summary>
+        /// <summary>The title of a list of the client object model (.WorkflowFileRewrite maps list ids between webs by it).</summary>
         public static string GetTitle(this Microsoft.SharePoint.Client.List list) => list.Title;
 
         extension(SPList list)
@@ -65,7 +65,7 @@ namespace Pelvera.XPlica.Exporting
         public static int RetrieveTimezoneMode(this SPList list) => (int)list.DateTimeMetadataValueKind;
         public static bool IsVersioningEnabled(this SPList list) => list.EnableVersioning;
         public static int GetTemplateType(this SPList list) => list.ServerTemplate;
-        /// <summary>The list's form pages (the pages whose web parts .3 migrates).</summary>
+        /// <summary>The list's form pages (the pages whose web parts .ListWebParts migrates).</summary>
         public static List<string> GetFormPageSWPFiles(this SPList list) => list.GetFormPages();
         public static List<string> RetrieveFormUrlsByContentType(this SPList list) => list.GetFormPages();
         /// <summary>The web parts of a page of the list's web (the page's web part XML).</summary>

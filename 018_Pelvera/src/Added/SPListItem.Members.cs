@@ -1,5 +1,5 @@
 // The list item model (part 032's SPListItem) under the names the main version's TaskRunnerCore partials read it by
-// (missing from the first commit): .4, .5, .9, .13, .14, .22, .24, .25, .29, .30, .31, .32, .33, .39, .45, .58, .63 call
+// (missing from the first commit): .ExportListItem, .ItemPermissions, .ReferenceColumns, .FolderItemsAndAttachments, .WriteListItem, .ImportFolderItem, .FolderImport, .ListViews, .ListPermissionsCsom, .CreateNewItem, .UpdateItems, .MetadataValues, .ColumnValues, .PersistMetadata, .InventoryProcess, .IncrementalRules, .MigrateWeb call
 // these on their source and target items (XListItem, SOMListItem, IItem, SourceListItem, XPlicaListItem, RemoteItem, ...,
 // all joined onto SPListItem in the project file), and on the item versions they export (032's SPListItemVersion). Each
 // hands on to what SPListItem, its list, web and request managers already do.
@@ -12,9 +12,9 @@ using Pelvera.SharePoint.Remoting.RequestManagement;
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     /// <summary>
-    /// What an earlier run recorded of an object for the incremental modes (.58): whether it was created by it, and whether
+    /// What an earlier run recorded of an object for the incremental modes (.IncrementalRules): whether it was created by it, and whether
     /// it was found equal to the target. The program keeps no such record on its objects, so both stay false and the
-    /// incremental run overwrites, as .58 does for an object without a record.
+    /// incremental run overwrites, as .IncrementalRules does for an object without a record.
     /// </summary>
     public sealed class ObjectMigrationStatus
     {
@@ -39,7 +39,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public string RelativeUrl => item.Url;
             public string FolderPath => item.ParentFolder != null ? item.ParentFolder.FolderUrl : string.Empty;
             public string WebUrl => item.ParentWeb.Url;
-            /// <summary>The web the item is stored in (.32 reads its WebUrl as the item's destination).</summary>
+            /// <summary>The web the item is stored in (.MetadataValues reads its WebUrl as the item's destination).</summary>
             public SPWeb FilePhysicalPath => item.ParentWeb;
             public SPWeb SourceSite => item.ParentWeb;
             /// <summary>The item's field values (internal name → value), read by name and tested with Contains.</summary>
@@ -50,16 +50,16 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public Hashtable ObjectAttributes => item.ListItemProperties;
             public Hashtable TaxonomyFieldNames => item.ListItemProperties;
             public System.Version VersionID => item.Version;
-            /// <summary>The time of the item's current version (.4 hands it to CanExportFile as the version's date).</summary>
+            /// <summary>The time of the item's current version (.ExportListItem hands it to CanExportFile as the version's date).</summary>
             public DateTime VersionLabel => item.TimeModified;
-            /// <summary>Whether the item is of the video content type (.13 hands it on to ImportFolderItem).</summary>
+            /// <summary>Whether the item is of the video content type (.FolderItemsAndAttachments hands it on to ImportFolderItem).</summary>
             public bool IsVideoFile => string.Equals(item.ContentTypeName, "Video", StringComparison.OrdinalIgnoreCase);
             /// <summary>Whether the folder the item stands in exists (items of the root folder: the list's).</summary>
             public bool IsFolderExists => item.ParentFolder == null || item.ParentFolder.Exists;
             /// <summary>The item is saved through UpdateMetadata, never through a separate system update, so the regular
             /// update always runs.</summary>
             public bool IsSystemUpdateUsed => false;
-            /// <summary>Deletes the target item whose ID the ID-retention loop (.30) moves past; false when it can't be deleted.</summary>
+            /// <summary>Deletes the target item whose ID the ID-retention loop (.CreateNewItem) moves past; false when it can't be deleted.</summary>
             public bool CanDeleteItem => item.Delete();
             // The incremental modes' record of earlier runs: see ObjectMigrationStatus.
             public bool FromDateStatus => false;
@@ -127,7 +127,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public SPWeb Context() => item.ParentWeb;
             public bool IsLibraryFile() => item.ContainingList.BaseType == (int)SPBaseType.DocumentLibrary;
 
-            // The item's metadata as .41's UpdateSystemData(FileFolderMetadata, bool) fills it before the item's update sends it.
+            // The item's metadata as .UpdateSystemData's UpdateSystemData(FileFolderMetadata, bool) fills it before the item's update sends it.
             /// <summary>The field of the item's list with that internal name; null where the list has none.</summary>
             public SPField GetField(string internalName) => item.ContainingList != null ? item.ContainingList.Fields[internalName] : null;
             /// <summary>032's update encodes each value as it sends it, so no quote is escaped in the values held here.</summary>
@@ -201,7 +201,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 return string.Empty;
             }
 
-            /// <summary>A user field of the item (.33): the SPField overload of SetFieldValue that the caller uses for its value
+            /// <summary>A user field of the item (.ColumnValues): the SPField overload of SetFieldValue that the caller uses for its value
             /// records the field's type with the value, so nothing is left to register here.</summary>
             public void RegisterUserField(string internalName)
             {
@@ -226,7 +226,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             {
                 _ = item.ListItemProperties;
             }
-            /// <summary>Deletes the target item in the ID-retention loop (.29); false when it can't be deleted.</summary>
+            /// <summary>Deletes the target item in the ID-retention loop (.ListPermissionsCsom); false when it can't be deleted.</summary>
             public bool needToDelete() => item.Delete();
 
             /// <summary>A list item holds no child items: the count stays as it is and the answer is false.</summary>
@@ -287,7 +287,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                 }
             }
         }
-            // A version of a list item (032's SPListItemVersion), as .13 and .14 read the versions they export.
+            // A version of a list item (032's SPListItemVersion), as .FolderItemsAndAttachments and .WriteListItem read the versions they export.
         extension(SPListItemVersion version)
         {
             public SPListItem ListItem => version.Item;

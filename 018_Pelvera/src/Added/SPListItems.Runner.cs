@@ -1,9 +1,9 @@
 // More of the program's list, field, file, query and request result model (part 032's SPList, SPField,
 // SPFieldCollection, SPFile, SPQuery, AttachmentRequestResult) under the names the main version's TaskRunnerCore partials
 // read them by: missing from the first commit. Each hands on to what 032's classes already do. Callers: TaskRunnerCore.cs
-// (GetProxyFile, SetFolder), .12 (OpenBinaryStream, Length, OpenWriteStream), .18 (ConvertLookupValuesToCAMLFormat),
-// .31 (History), .33 (RemoveDefault, DefaultUser), .44 (Schema, FieldSchemaCollection, Field, ManageLookUpValue,
-// GetItemAtIndex), .48 (SPList.Id), .50 (SPListItem.List), .61 (SPListItem.Folder), .23 (Template.webTemplateId).
+// (GetProxyFile, SetFolder), .WorkflowFileRewrite (OpenBinaryStream, Length, OpenWriteStream), .ProcessList (ConvertLookupValuesToCAMLFormat),
+// .UpdateItems (History), .ColumnValues (RemoveDefault, DefaultUser), .ExportProcess (Schema, FieldSchemaCollection, Field, ManageLookUpValue,
+// GetItemAtIndex), .AssociateWorkflows2013 (SPList.Id), .Workflows2013 (SPListItem.List), .ExportControllers (SPListItem.Folder), .CreateSiteAndFolders (Template.webTemplateId).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -16,7 +16,7 @@ namespace Pelvera.XPlica.Exporting
 {
     internal static class SPListItemsRunnerMembers
     {
-        /// <summary>The user a field gives as its default, where the run sets it (a CurrentUser default, .33).</summary>
+        /// <summary>The user a field gives as its default, where the run sets it (a CurrentUser default, .ColumnValues).</summary>
         private sealed class FieldDefaults
         {
             public string DefaultUser = string.Empty;
@@ -26,10 +26,10 @@ namespace Pelvera.XPlica.Exporting
 
         extension(SPField spField)
         {
-            /// <summary>The field holds no default value of its own, so an empty value gets the run's configured default (.33).</summary>
+            /// <summary>The field holds no default value of its own, so an empty value gets the run's configured default (.ColumnValues).</summary>
             public bool RemoveDefault => string.IsNullOrEmpty(spField.DefaultValue);
 
-            /// <summary>The user the field takes as default for a CurrentUser default (.33 sets the source web's current user).</summary>
+            /// <summary>The user the field takes as default for a CurrentUser default (.ColumnValues sets the source web's current user).</summary>
             public string DefaultUser
             {
                 get => _fieldDefaults.GetOrCreateValue(spField).DefaultUser;
@@ -46,7 +46,7 @@ namespace Pelvera.XPlica.Exporting
         public static string ManageLookUpValue(this SPField field, string value, ref string compiledValue, ref string compiledText)
             => field.GetCompiledValue(value, ref compiledValue, ref compiledText);
 
-        // The list's schema as .44 reads it: the list, its field collection and a field of it by internal name.
+        // The list's schema as .ExportProcess reads it: the list, its field collection and a field of it by internal name.
         extension(IXPlicaList list)
         {
             public SPList Schema => list.List;
@@ -55,21 +55,21 @@ namespace Pelvera.XPlica.Exporting
         extension(SPList spList)
         {
             public SPFieldCollection FieldSchemaCollection => spList.Fields;
-            /// <summary>The list's id (.48 hands the destination's history and task lists' ids to the workflow association).</summary>
+            /// <summary>The list's id (.AssociateWorkflows2013 hands the destination's history and task lists' ids to the workflow association).</summary>
             public Guid Id => spList.ID;
         }
 
         extension(SPListItem spItem)
         {
-            /// <summary>The item's list (.50 enumerates the workflows of the item's list).</summary>
+            /// <summary>The item's list (.Workflows2013 enumerates the workflows of the item's list).</summary>
             public SPList List => spItem.ParentList;
-            /// <summary>The folder the item is in (.61 recreates it at the destination).</summary>
+            /// <summary>The folder the item is in (.ExportControllers recreates it at the destination).</summary>
             public SPFolder Folder => spItem.ParentFolder;
         }
 
         extension(Pelvera.SharePoint.Remoting.SiteManagement.Template template)
         {
-            /// <summary>The site template's code (.23 maps the task's template codes through it): its Name, as CreateSite takes it.</summary>
+            /// <summary>The site template's code (.CreateSiteAndFolders maps the task's template codes through it): its Name, as CreateSite takes it.</summary>
             public string webTemplateId => template.Name;
         }
 
@@ -81,7 +81,7 @@ namespace Pelvera.XPlica.Exporting
 
         /// <summary>
         /// The list's approval statuses, text to code (0 approved, 1 rejected, 2 pending, 3 draft, 4 scheduled), as the
-        /// list names them (032's GetApprovalStatusText): .31 maps an item's status text through it.
+        /// list names them (032's GetApprovalStatusText): .UpdateItems maps an item's status text through it.
         /// </summary>
         public static Dictionary<string, int> History(this SPList list)
         {
@@ -95,7 +95,7 @@ namespace Pelvera.XPlica.Exporting
             return statuses;
         }
 
-        // The file's content (032's OpenBinary) and size, as .12 reads a workflow file.
+        // The file's content (032's OpenBinary) and size, as .WorkflowFileRewrite reads a workflow file.
         public static Stream OpenBinaryStream(this SPFile file) => file.OpenBinary();
         public static Stream OpenWriteStream(this SPFile file, bool buffered, ApplicationProtocolLayerType protocol) => file.OpenBinary();
         public static double Length(this SPFile file) => file.Size;

@@ -1,4 +1,4 @@
-// The content type batch of the server-service client (missing from the first commit): TaskRunnerCore.46 hands the
+// The content type batch of the server-service client (missing from the first commit): TaskRunnerCore.CreateContentTypes hands the
 // source content type chain of an SP2010 destination, flattened into ContentTypeDetails (name, parent, description,
 // group, column names), to CreateContentType, which the service's CreateContentTypes (part 036) creates on its web; it
 // answers its notes and the errors of the types that failed.

@@ -1,6 +1,6 @@
 // The calls of the server-service client that the main TaskRunnerCore partials make and that its first edition does not
-// hold (missing from the first commit): .2 (solution packages), .3 (the constructor with its arguments in another order), .5 (an item's own permissions), .19 (external-data
-// identifiers), .24 (a document set's version), .26 (a list's own permissions), .32 (an item saved by its id), .39 (a
+// hold (missing from the first commit): .ExportWeb (solution packages), .ListWebParts (the constructor with its arguments in another order), .ItemPermissions (an item's own permissions), .BusinessDataValues (external-data
+// identifiers), .FolderImport (a document set's version), .MigratePermissions (a list's own permissions), .MetadataValues (an item saved by its id), .PersistMetadata (a
 // list item's system values). Each hands on to the service's operation (parts 036/037) that does it; where none does
 // (the solution packages, an external-data record by a column's filter value), it gives the answer its caller takes as
 // "nothing to do" / "not known".
@@ -15,14 +15,14 @@ namespace Pelvera.XPlica.Exporting.SOM
 {
     public partial class SPMetadataRemoteUpdater
     {
-        /// <summary>The form .3 opens the client in: the web's URL, its server version, its connection and its name.</summary>
+        /// <summary>The form .ListWebParts opens the client in: the web's URL, its server version, its connection and its name.</summary>
         public SPMetadataRemoteUpdater(string url, SPVersion version, HttpRequestManager requestManager, string name)
             : this(url, name, requestManager, version)
         {
         }
 
         /// <summary>The features whose solution packages are copied to the destination. No operation of the service reads
-        /// or writes a solution package, so there are none (.2 then copies nothing).</summary>
+        /// or writes a solution package, so there are none (.ExportWeb then copies nothing).</summary>
         public List<string> GetFeaturesList()
         {
             return new List<string>();

@@ -373,7 +373,7 @@ namespace Pelvera.XPlica.Exporting.SOM
         }
 
         /// <summary>The terms of the term store whose label is the label, in the language (023's engine: a keyword column's
-        /// terms by label, TaskRunnerCore.8), read through the client library on the connection's web.</summary>
+        /// terms by label, TaskRunnerCore.CreateList), read through the client library on the connection's web.</summary>
         public XPlicaListManagement14.TermDetails[] GetTermsByLabel(Guid termStoreId, int lcid, string label, int count)
         {
             ClientContext context = _requestManager.CreateClientContext(_webUrl);

@@ -81,12 +81,12 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         [SoapDocumentMethod(Ns + "CreateSiteColumn", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public string[] CreateSiteColumn(ColumnDetails[] fieldDetails) { return (string[])Invoke("CreateSiteColumn", new object[] { fieldDetails })[0]; }
 
-        // Creates content types on the service's web (TaskRunnerCore.46, through SPMetadataRemoteUpdater.ContentTypes.cs).
+        // Creates content types on the service's web (TaskRunnerCore.CreateContentTypes, through SPMetadataRemoteUpdater.ContentTypes.cs).
         [SoapHeader("SPMetadataUpdaterHeaderValue")]
         [SoapDocumentMethod(Ns + "CreateContentTypes", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public string[] CreateContentTypes(ContentTypeDetails[] details) { return (string[])Invoke("CreateContentTypes", new object[] { details })[0]; }
 
-        // Whether the list at that URL has its own permissions (TaskRunnerCore.26, through SPMetadataRemoteUpdater.Runner.cs).
+        // Whether the list at that URL has its own permissions (TaskRunnerCore.MigratePermissions, through SPMetadataRemoteUpdater.Runner.cs).
         [SoapHeader("SPServiceHeaderValue", Direction = SoapHeaderDirection.InOut)]
         [SoapDocumentMethod(Ns + "HasUniqueRoleAssignments", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public bool HasUniqueRoleAssignments(string listUrl) { return (bool)Invoke("HasUniqueRoleAssignments", new object[] { listUrl })[0]; }
@@ -97,7 +97,7 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         [SoapDocumentMethod(Ns + "GetBdcFilters", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public string[] GetBdcFilters(string url, Guid listGuid, string fieldName) { return (string[])Invoke("GetBdcFilters", new object[] { url, listGuid, fieldName })[0]; }
 
-        // An external-data record by its encoded identifier (TaskRunnerCore.19).
+        // An external-data record by its encoded identifier (TaskRunnerCore.BusinessDataValues).
         [SoapHeader("SPMetadataFetcherHeaderValue")]
         [SoapDocumentMethod(Ns + "GetLobRecordByID", RequestNamespace = Ns, ResponseNamespace = Ns, Use = SoapBindingUse.Literal, ParameterStyle = SoapParameterStyle.Wrapped)]
         public LobSystemDetails GetLobRecordByID(string url, Guid listGuid, string fieldName, string encodedIdentifier) { return (LobSystemDetails)Invoke("GetLobRecordByID", new object[] { url, listGuid, fieldName, encodedIdentifier })[0]; }

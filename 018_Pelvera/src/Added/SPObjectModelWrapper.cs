@@ -1,4 +1,4 @@
-// The object wrappers another version's runner takes its list, folder, file and item in (TaskRunnerCore.4.2's rule checks,
+// The object wrappers another version's runner takes its list, folder, file and item in (TaskRunnerCore.RuleChecks's rule checks,
 // Pelvera.XPlica.Exporting.SPObjectModelWrapper; missing from the first commit): each wraps the program's own object
 // (032's SPList, SPFolder, SPFile, SPListItem), which converts into it, so the main set's callers hand their objects on.
 using R = Pelvera.SharePoint.Remoting;

@@ -1,5 +1,5 @@
-// What the engine's TaskRunnerCore partials (.cs, .2, .3, .4, .5, .6, .7, .9, .10, .11, .12, .15, .17, .18, .19, .21, .22,
-// .23, .26, .27, .28, .29, .30, .33, .37, .38, .40, .44, .45, .47, .56, .57, .59, .61, .63) and CAMLSettings read of the
+// What the engine's TaskRunnerCore partials (.cs, .ExportWeb, .ListWebParts, .ExportListItem, .ItemPermissions, .ObjectPermissions, .DestinationAssociation, .ReferenceColumns, .WriteFile, .WorkflowConfigFiles, .WorkflowFileRewrite, .ExportFolder, .EnumerateList, .ProcessList, .BusinessDataValues, .ImportFile, .ImportFolderItem,
+// .CreateSiteAndFolders, .MigratePermissions, .UserGroups, .AssignPermissions, .ListPermissionsCsom, .CreateNewItem, .ColumnValues, .SystemUserMapping, .ContentTypeAndComments, .PersistSystemData, .ExportProcess, .InventoryProcess, .AssociateWorkflows, .ListsAndMetadataFiles, .UserColumnRules, .MetadataRuleRows, .ExportControllers, .MigrateWeb) and CAMLSettings read of the
 // program's web, version, role and area model (part 032's SPWeb, SPVersion, SPRoleDefinitionCollection, SPRoleDefinition,
 // Area) under the names other versions gave it: missing from the first commit. Each member hands on to what 032's classes already hold; where they keep nothing of the kind, the web is read
 // through its client context (032's connection, over the client library).
@@ -513,7 +513,7 @@ namespace Pelvera.XPlica.Exporting
             public string PermissionName => role.Name;
         }
 
-        // The portal area (032's Area) under the names the area export (TaskRunnerCore.cs, .7, .63) reads it by.
+        // The portal area (032's Area) under the names the area export (TaskRunnerCore.cs, .DestinationAssociation, .MigrateWeb) reads it by.
         extension(Area area)
         {
             public string Name => area.Title;

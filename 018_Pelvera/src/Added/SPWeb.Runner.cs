@@ -1,12 +1,12 @@
 // More of the program's web, version and connection model (part 032's SPWeb, SPList, SPVersionFamily, HttpRequestManager)
 // and of the client library's credentials, under the names the main version's TaskRunnerCore partials read them by:
 // missing from the first commit. Each member hands on to what 032's classes (or the client library stand-in) already do.
-// Callers: TaskRunnerCore.cs (GetWebManager, GetWebById), .2 (LoadWebDetails), .3 (GetLibraryRootFolderName,
-// GetStsGroupName), .44 (WebSkeleton), .4
-// (SourceWeb, SourceSiteCollection, SourceSite, Version), .9 (SPFileCollection.Url), .12 (SpVersion), .16
-// (implicitMajorVersion), .18 (SetAlert), .22 (GetSPList), .25 (GetAbsPathSegments), .37 (GetUserProperties), .38
-// (GetUserIDOf), .44 (CreateSPOSubSite), .46 (VersionFamily, CreateContentTypeHierarchy), .50 (GetListByTitle), .52
-// (GetURL, GetDestinationUser), .53 (GetSharePointVersion, MajorVersion), .54 (GetTargetAdminURL), .56
+// Callers: TaskRunnerCore.cs (GetWebManager, GetWebById), .ExportWeb (LoadWebDetails), .ListWebParts (GetLibraryRootFolderName,
+// GetStsGroupName), .ExportProcess (WebSkeleton), .ExportListItem
+// (SourceWeb, SourceSiteCollection, SourceSite, Version), .ReferenceColumns (SPFileCollection.Url), .WorkflowFileRewrite (SpVersion), .MigrateList
+// (implicitMajorVersion), .ProcessList (SetAlert), .ImportFolderItem (GetSPList), .ListViews (GetAbsPathSegments), .SystemUserMapping (GetUserProperties), .ContentTypeAndComments
+// (GetUserIDOf), .ExportProcess (CreateSPOSubSite), .CreateContentTypes (VersionFamily, CreateContentTypeHierarchy), .Workflows2013 (GetListByTitle), .TemplatesAndNavigation
+// (GetURL, GetDestinationUser), .PauseWorkflows (GetSharePointVersion, MajorVersion), .PrepareExport (GetTargetAdminURL), .ListsAndMetadataFiles
 // (GetObjectResolver, GetObject), .Export (GetVersion).
 using System;
 using System.Collections.Generic;
@@ -24,21 +24,21 @@ namespace Pelvera.XPlica.Exporting
         {
             /// <summary>The site collection the web belongs to (its top web).</summary>
             public SPWeb SourceSiteCollection => web.TopRoot ?? web;
-            /// <summary>The web itself, as the site whose version .4 reads (SourceSiteCollection.SourceSite.SPVersion).</summary>
+            /// <summary>The web itself, as the site whose version .ExportListItem reads (SourceSiteCollection.SourceSite.SPVersion).</summary>
             public SPWeb SourceSite => web;
-            /// <summary>The web's structure as .44 compares source and destination (WebSkeleton: 032's Area): its portal area.</summary>
+            /// <summary>The web's structure as .ExportProcess compares source and destination (WebSkeleton: 032's Area): its portal area.</summary>
             public Area WebSkeleton => web.AssociatedArea;
         }
 
         extension(SPList list)
         {
-            /// <summary>The list's web (.4 reads the source site's version through it).</summary>
+            /// <summary>The list's web (.ExportListItem reads the source site's version through it).</summary>
             public SPWeb SourceWeb => list.ParentWeb;
         }
 
         extension(SPVersionFamily family)
         {
-            /// <summary>The family itself, as .4 compares SPVersion.Version with a family.</summary>
+            /// <summary>The family itself, as .ExportListItem compares SPVersion.Version with a family.</summary>
             public SPVersionFamily Version => family;
             /// <summary>The server's major version number of the family (2003: 11, 2007: 12, 2010: 14, 2013: 15, online: 16).</summary>
             public int implicitMajorVersion => MajorVersionOf(family);
@@ -46,19 +46,19 @@ namespace Pelvera.XPlica.Exporting
 
         extension(SPVersion version)
         {
-            /// <summary>The server's family, as .53 compares GetSharePointVersion().MajorVersion with a family.</summary>
+            /// <summary>The server's family, as .PauseWorkflows compares GetSharePointVersion().MajorVersion with a family.</summary>
             public SPVersionFamily MajorVersion => version.Family;
         }
 
         /// <summary>The server's family, as .Export compares GetServerInfo().GetVersion() with 2 (2010).</summary>
         public static SPVersionFamily GetVersion(this SPVersion version) => version.Family;
 
-        /// <summary>The server version of the list's web (.53).</summary>
+        /// <summary>The server version of the list's web (.PauseWorkflows).</summary>
         public static SPVersion GetSharePointVersion(this IXPlicaList list) => list.List.ParentWeb.Version;
 
         extension(SPFileCollection files)
         {
-            /// <summary>The URL of the folder the files are in (.9: the source list's root folder).</summary>
+            /// <summary>The URL of the folder the files are in (.ReferenceColumns: the source list's root folder).</summary>
             public string Url => files.Folder?.Url ?? string.Empty;
         }
 
@@ -76,7 +76,7 @@ namespace Pelvera.XPlica.Exporting
             }
         }
 
-        /// <summary>The non-empty segments of the URL's path (.25 copies the quick launch setting only below the top web).</summary>
+        /// <summary>The non-empty segments of the URL's path (.ListViews copies the quick launch setting only below the top web).</summary>
         public static IEnumerable<string> GetAbsPathSegments(this string url)
             => new Uri(url).AbsolutePath.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
 
@@ -89,7 +89,7 @@ namespace Pelvera.XPlica.Exporting
 
         /// <summary>
         /// The user's account (login) name, e-mail, display name and id on the web, found by name or id, keyed as the
-        /// runner reads them (.37); null when the web knows no such user.
+        /// runner reads them (.SystemUserMapping); null when the web knows no such user.
         /// </summary>
         public static Dictionary<string, string> GetUserProperties(this SPWeb web, string value, UserIDQueryType queryType, bool reload)
         {
@@ -113,7 +113,7 @@ namespace Pelvera.XPlica.Exporting
         }
 
         /// <summary>
-        /// The root folder name of the web's list or library that holds the web-relative path (.3: "Lists/T/AllItems.aspx"
+        /// The root folder name of the web's list or library that holds the web-relative path (.ListWebParts: "Lists/T/AllItems.aspx"
         /// gives T); empty when no list of the web holds it.
         /// </summary>
         public static string GetLibraryRootFolderName(this SPWeb web, string webRelativePath)
@@ -132,7 +132,7 @@ namespace Pelvera.XPlica.Exporting
         }
 
         /// <summary>
-        /// The tenant administration URL of the web's server (.54 opens the workflow context there): an online host
+        /// The tenant administration URL of the web's server (.PrepareExport opens the workflow context there): an online host
         /// "name.sharepoint.com" has it at "name-admin.sharepoint.com"; any other server administers at its own base URL.
         /// </summary>
         public static string GetTargetAdminURL(this SPWeb web)
@@ -146,19 +146,19 @@ namespace Pelvera.XPlica.Exporting
 
         public static string GetURL(this SPWeb web) => web.Url;
 
-        /// <summary>The name the server-service client knows the web by (only for its log, .3): the web's title.</summary>
+        /// <summary>The name the server-service client knows the web by (only for its log, .ListWebParts): the web's title.</summary>
         public static string GetStsGroupName(this SPWeb web) => web.Title;
 
-        /// <summary>The portal area the web stands for (.2 walks a 2007 source's areas from it; null for a plain web).</summary>
+        /// <summary>The portal area the web stands for (.ExportWeb walks a 2007 source's areas from it; null for a plain web).</summary>
         public static Area LoadWebDetails(this SPWeb web) => web.AssociatedArea;
 
-        /// <summary>The web's server family (.46 picks how content types are created by it).</summary>
+        /// <summary>The web's server family (.CreateContentTypes picks how content types are created by it).</summary>
         public static SPVersionFamily VersionFamily(this SPWeb web) => web.Version.Family;
 
         /// <summary>The web's list of that title (032's GetListbyTitle).</summary>
         public static SPList GetListByTitle(this SPWeb web, string title) => web.GetListbyTitle(title);
 
-        /// <summary>Creates the chain of content types (parents first) on the web (.46); returns the server's error text, empty when created.</summary>
+        /// <summary>Creates the chain of content types (parents first) on the web (.CreateContentTypes); returns the server's error text, empty when created.</summary>
         public static string CreateContentTypeHierarchy(this SPWeb web, List<SPContentType> contentTypes, ref string errorMessage)
             => web.ContentTypes.CreateContentTypesCSOM(contentTypes) ?? string.Empty;
 
@@ -182,7 +182,7 @@ namespace Pelvera.XPlica.Exporting
         }
 
         /// <summary>
-        /// Creates a source alert for the user on the web's list (.18) through the program's server service (its
+        /// Creates a source alert for the user on the web's list (.ProcessList) through the program's server service (its
         /// CreateAlerts operation, as the other alert steps do); returns the service's error text, empty when it was created.
         /// </summary>
         public static string SetAlert(this SPWeb web, Guid listId, int itemId, string title, int alertType, int eventType, int deliveryChannel,
@@ -220,7 +220,7 @@ namespace Pelvera.XPlica.Exporting
             }
         }
 
-        /// <summary>The web's list that holds the URL (032's GetList; null when no list of the web holds it), as .22 opens the destination folder's list.</summary>
+        /// <summary>The web's list that holds the URL (032's GetList; null when no list of the web holds it), as .ImportFolderItem opens the destination folder's list.</summary>
         public static IXPlicaList GetSPList(this SPWeb web, string url)
         {
             SPList list = web.GetList(url);
@@ -248,7 +248,7 @@ namespace Pelvera.XPlica.Exporting
         }
 
         /// <summary>
-        /// Creates a site collection at the URL through the tenant administration at adminUrl (.44, online destinations);
+        /// Creates a site collection at the URL through the tenant administration at adminUrl (.ExportProcess, online destinations);
         /// false, with the server's message in status, when it can't be created.
         /// </summary>
         public static bool CreateSPOSubSite(this HttpRequestManager requestManager, string adminUrl, string title, string owner, string url, string template, int lcid, ref string status)

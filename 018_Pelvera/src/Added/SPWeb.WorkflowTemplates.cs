@@ -1,5 +1,5 @@
-// The web's workflow templates by name (missing from the first commit): .52's ProcessWorkflowData rewrites a workflow's
-// association data only for a template the source web lists (GetWorkflowTemplatesname().ContainsKey(name)), and .53's
+// The web's workflow templates by name (missing from the first commit): .TemplatesAndNavigation's ProcessWorkflowData rewrites a workflow's
+// association data only for a template the source web lists (GetWorkflowTemplatesname().ContainsKey(name)), and .PauseWorkflows's
 // CreateUnavailableWorkflows asks whether a template id is among the source web's (GetWFTypesMap().ContainsValue(id)).
 // Both read the same map: template name -> template id, as the web's client object model lists them.
 using System;

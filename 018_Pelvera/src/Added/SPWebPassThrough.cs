@@ -31,7 +31,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static SPWeb GetTopSite(this SPWeb web) => web.TopRoot;
         public static int GetWebsCount(this SPWeb web) => web.Webs.Count;
         public static int GetListsCount(this SPWeb web) => web.Lists.Count;
-        // Its callers (.27) take it as the web's address: the action's destination (as .26 sets it) and a client context's URL.
+        // Its callers (.UserGroups) take it as the web's address: the action's destination (as .MigratePermissions sets it) and a client context's URL.
         public static string GetSiteTitle(this SPWeb web) => web.Url;
         public static SPVersion GetSPVersion(this SPWeb web) => web.Version;
         public static string GetRelativeURL(this SPWeb web) => web.RelativeUrl;

@@ -1,6 +1,6 @@
-// The names TaskRunnerCore.52 (UpdateNavigationLink: the quick launch and top link rewrite after a site is moved) reads
+// The names TaskRunnerCore.TemplatesAndNavigation (UpdateNavigationLink: the quick launch and top link rewrite after a site is moved) reads
 // a web's server and the runner's navigation nodes by, joined onto the one model (032's SPWeb, SPVersion and
-// NavigationNodes, the nodes .44 keeps per destination web). Missing from the first commit: .52 was written over another
+// NavigationNodes, the nodes .ExportProcess keeps per destination web). Missing from the first commit: .TemplatesAndNavigation was written over another
 // version's web and navigation model.
 using System.Collections.Generic;
 using Pelvera.SharePoint.Remoting;
@@ -11,7 +11,7 @@ namespace Pelvera.XPlica.Exporting
     {
         extension(SPWeb web)
         {
-            /// <summary>The server the web stands on (its version; .52 compares its family).</summary>
+            /// <summary>The server the web stands on (its version; .TemplatesAndNavigation compares its family).</summary>
             public SPVersion GetPortalType() => web.Version;
         }
 

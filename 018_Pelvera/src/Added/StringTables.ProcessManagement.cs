@@ -363,7 +363,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     {
         public const string BatchUpdateDefinition = nameof(BatchUpdateDefinition);
         public const string StrLeaf = nameof(StrLeaf);
-        // The field types .32 treats as user columns (a list it looks a field's type up in).
+        // The field types .MetadataValues treats as user columns (a list it looks a field's type up in).
         public static readonly string[] UserTypes = { nameof(UserTypes) };
     }
 

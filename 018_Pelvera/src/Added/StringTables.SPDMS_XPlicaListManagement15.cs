@@ -1,4 +1,4 @@
-// The string table SPDMS_XPlicaListManagement15 that TaskRunnerCore.46 (content type creation and association) reads
+// The string table SPDMS_XPlicaListManagement15 that TaskRunnerCore.CreateContentTypes (content type creation and association) reads
 // through its instance i (SPDMS_XPlicaListManagement15.i._Contenttype, ...): missing from the first commit (no byte block
 // anywhere). Placeholders per BUILD.md: each member returns its own name, in the form the caller reads it.
 namespace Pelvera.XPlica.Exporting.XPlicaListManagement15

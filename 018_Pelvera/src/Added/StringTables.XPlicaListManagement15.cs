@@ -6,7 +6,7 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement15
 {
     internal static class CoreResources
     {
-        // The message table TaskRunnerCore.56 reads as CoreResources.MessageResourceStrings.X.
+        // The message table TaskRunnerCore.ListsAndMetadataFiles reads as CoreResources.MessageResourceStrings.X.
         internal static class MessageResourceStrings
         {
             public const string ErrorStatus = nameof(ErrorStatus);

@@ -41,8 +41,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             this.destinationCookieContainer = destinationContainer;
         }
 
-        // The steps of an export run, which the runner overrides (TaskRunnerCore .42: Initialize, PrepareExportProcess;
-        // .43: BeginExportProcess; .44: ExportProcess; .55: EndExportProcess). A runner that overrides none exports nothing.
+        // The steps of an export run, which the runner overrides (TaskRunnerCore .Initialization: Initialize, PrepareExportProcess;
+        // .BeginExportProcess: BeginExportProcess; .ExportProcess: ExportProcess; .RunTask: EndExportProcess). A runner that overrides none exports nothing.
         internal virtual void Initialize()
         {
         }

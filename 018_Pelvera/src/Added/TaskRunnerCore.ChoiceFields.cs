@@ -1,7 +1,7 @@
-// TaskRunnerCore.UpdateChoicesFields (missing from the first commit): .44 and .55 call it before they let go of a
-// destination list, .56 right after it built the list pair's cache (ListDetailsCache .4). The cache keeps, per
-// destination choice field, its choices plus the values the copied items brought that the field did not offer (.33, .34,
-// .38 add them); this writes them back into the field's schema (CHOICES) and updates the list field through 032's
+// TaskRunnerCore.UpdateChoicesFields (missing from the first commit): .ExportProcess and .RunTask call it before they let go of a
+// destination list, .ListsAndMetadataFiles right after it built the list pair's cache (ListDetailsCache .DestinationFields). The cache keeps, per
+// destination choice field, its choices plus the values the copied items brought that the field did not offer (.ColumnValues, .SpecificValues,
+// .ContentTypeAndComments add them); this writes them back into the field's schema (CHOICES) and updates the list field through 032's
 // SPField.Update (CSOM or the Lists web service, with the destination web's own connection and credentials), so the
 // copied values are valid choices. With applyDefaultChoices the cache's default choices (DefaultChoiceFields) are set as
 // the fields' defaults too. Failures are logged per field and do not stop the run.

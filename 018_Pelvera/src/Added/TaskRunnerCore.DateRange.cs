@@ -1,4 +1,4 @@
-// TaskRunnerCore.PrepareDateRange, which the incremental-run partials call (.58): the date ranges of .4.2's
+// TaskRunnerCore.PrepareDateRange, which the incremental-run partials call (.IncrementalRules): the date ranges of .RuleChecks's
 // IdentifyDateRange under the name the main set calls them by.
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {

@@ -1,6 +1,6 @@
 // The folder export handler's Prepare (missing from the first commit): TaskRunnerCore.cs (and its GenericRequestHandler)
 // prepares each export handler through IListItemExport.Prepare with the runner, the source list, the destination folder and whether the run created
-// the list, as ItemExportHandler (.61) takes them; its Export (.61) reads what this sets.
+// the list, as ItemExportHandler (.ExportControllers) takes them; its Export (.ExportControllers) reads what this sets.
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     public partial class TaskRunnerCore

@@ -94,11 +94,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private ulong _entryItemCompleted;
         private ulong _entryItemErrors;
         private ulong _entryItemIgnored;
-        // The run's entry counts are doubles: .45 adds a list's child item count to them as Convert.ToDouble, and resets
+        // The run's entry counts are doubles: .InventoryProcess adds a list's child item count to them as Convert.ToDouble, and resets
         // webs, lists and items in one chained assignment.
         private double _entryItemsCount;
         private int _entryListCompleted;
-        // ulong as the item error counters: .63 adds a web's list and sub-web counts to it as ulong.
+        // ulong as the item error counters: .MigrateWeb adds a web's list and sub-web counts to it as ulong.
         private ulong _entryListErrors;
         private int _entryListIgnored;
         private double _entryListsCount;

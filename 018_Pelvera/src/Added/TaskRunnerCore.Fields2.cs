@@ -1,6 +1,6 @@
 // More fields of TaskRunnerCore that its partial files use and no file of the first commit declares, typed from their
-// uses once TaskRunnerCore.62 (the engine's enums, WebPartManager, SelfLookupHandler) and the XPlicaListManagement12
-// proxy types are in the build. _eventSource is the event source that TaskRunnerCore.64 keeps as taskRunnerEventSource;
+// uses once TaskRunnerCore.NestedTypes (the engine's enums, WebPartManager, SelfLookupHandler) and the XPlicaListManagement12
+// proxy types are in the build. _eventSource is the event source that TaskRunnerCore.LibrarySettingsAndLogs keeps as taskRunnerEventSource;
 // UpdateRunnerUI is the three-argument form the partials call.
 using System;
 using System.Collections.Generic;
@@ -14,7 +14,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         // The run's current source and destination lists (IXPlicaList: see the project file).
         private IXPlicaList _sourceList;
         private IXPlicaList _destinationList;
-        // The cache of the current list pair's fields and mapping (ListDetailsCache .4), made for each list pair by .56.
+        // The cache of the current list pair's fields and mapping (ListDetailsCache .DestinationFields), made for each list pair by .ListsAndMetadataFiles.
         private ListDetailsCache _listCache;
         // The property table of the source file or item being copied (032's SPFile/SPListItem Properties).
         private System.Collections.Hashtable _propertiesTable;
@@ -30,7 +30,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private System.Windows.Forms.Form _parentWindow;
         private Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode _sourceAuthenticationMode { get { return sourceAuthenticationMode; } }
         private Pelvera.SharePoint.Remoting.RequestManagement.SPAuthenticationMode _destinationAuthenticationMode { get { return destinationAuthenticationMode; } }
-        // The client of the program's server service on the destination web (TaskRunnerCore.26 holds the source web's).
+        // The client of the program's server service on the destination web (TaskRunnerCore.MigratePermissions holds the source web's).
         private SOM.SPMetadataRemoteUpdater _x64updater;
         // The run's source and destination webs and their connections: the program's web model and request manager (032).
         private SPWeb _sourceWeb;
@@ -50,7 +50,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         // internal: WebDetailsCache passes the runner's current index on to UpdateRunnerUI.
         internal int _index;
         private ExportResult _exportResult = ExportResult.TaskNotStarted;
-        // Keyed by the destination item the 2013 workflow instances are started on (.10, .13, .14 add, .18 creates and starts them).
+        // Keyed by the destination item the 2013 workflow instances are started on (.WriteFile, .FolderItemsAndAttachments, .WriteListItem add, .ProcessList creates and starts them).
         private Dictionary<SPListItem, List<string>> _workflowInstances2013;
         private List<WebPartManager> _webPartDetails = new List<WebPartManager>();
         private List<WebPartManager> _filePageWebparts = new List<WebPartManager>();
@@ -73,12 +73,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// The form of UpdateRunnerUI that the partials call with the index of the entry in work (TaskRunnerCore.60
+        /// The form of UpdateRunnerUI that the partials call with the index of the entry in work (TaskRunnerCore.ActivityTracking
         /// holds the form without it, which reports index 0).
         /// </summary>
         public void UpdateRunnerUI(string status, long index, UIUpdateState state)
         {
-            // .23 and .45 hand the index as a long (their counters run past int); the event takes an int.
+            // .CreateSiteAndFolders and .InventoryProcess hand the index as a long (their counters run past int); the event takes an int.
             this._eventSource.OnTaskRunnerStatusUpdate(status, (int)index, "", "", "", "", "", (int)state);
         }
     }

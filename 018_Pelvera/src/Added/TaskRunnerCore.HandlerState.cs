@@ -1,4 +1,4 @@
-// The state of TaskRunnerCore's nested export handlers (TaskRunnerCore.cs, .61) that their constructors and Prepare
+// The state of TaskRunnerCore's nested export handlers (TaskRunnerCore.cs, .ExportControllers) that their constructors and Prepare
 // methods set and their OnCollect/Export methods read: the half of these partial classes that declares it is missing from
 // the first commit (Added/TaskRunnerCore.Handlers.cs holds the runner and counters). Typed from what the constructors
 // are handed: 032's Area, SPWeb, SPListItem, SPFolder and SPQuery, the run's list (IXPlicaList) and the item export

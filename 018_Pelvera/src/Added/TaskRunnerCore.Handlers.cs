@@ -1,4 +1,4 @@
-// The runner that TaskRunnerCore's nested export and request handlers (TaskRunnerCore.cs, .61's FolderExportHandler)
+// The runner that TaskRunnerCore's nested export and request handlers (TaskRunnerCore.cs, .ExportControllers's FolderExportHandler)
 // keep: their constructors set _runnerCore from the TaskRunnerCore that creates them; the half of these partial classes
 // that declares it is not in the first commit. With it, the handlers' own state that their methods use, typed from
 // those uses.

@@ -1,6 +1,6 @@
-// Names under which the main version's partials (.42, .60, TaskRunner.Core, ...) reach what TaskRunnerCore.64 holds under
+// Names under which the main version's partials (.Initialization, .ActivityTracking, TaskRunner.Core, ...) reach what TaskRunnerCore.LibrarySettingsAndLogs holds under
 // other names: the task details and list statistics of the run's result set (ExportProcessResult, which 039 reads), and
-// the one-message form of the error log that .5 writes its permission trace with.
+// the one-message form of the error log that .ItemPermissions writes its permission trace with.
 using System.Data;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.XPlica.Exporting.Schema;
@@ -9,20 +9,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     public partial class TaskRunnerCore
     {
-        /// <summary>Writes the task's row of the result set (TaskRunnerCore.64's UpdateTaskProcessDetails).</summary>
+        /// <summary>Writes the task's row of the result set (TaskRunnerCore.LibrarySettingsAndLogs's UpdateTaskProcessDetails).</summary>
         private void TrackTaskProcessDetails()
         {
             UpdateTaskProcessDetails();
         }
 
-        /// <summary>Writes the current list's statistics row of the result set (TaskRunnerCore.64's UpdateListProcessStatistics).</summary>
+        /// <summary>Writes the current list's statistics row of the result set (TaskRunnerCore.LibrarySettingsAndLogs's UpdateListProcessStatistics).</summary>
         private void TrackListItemProcessCount()
         {
             UpdateListProcessStatistics();
         }
 
-        // The run's mapping set (TaskRunnerCore.018's MappingDataSet) under the name .55 writes it by, and its user mapping
-        // table, which .20's AddUserMappingRow fills: one row a source user, keyed by it, with the destination user.
+        // The run's mapping set (TaskRunnerCore.ConstructorsAndCounters's MappingDataSet) under the name .RunTask writes it by, and its user mapping
+        // table, which .FileImportSetup's AddUserMappingRow fills: one row a source user, keyed by it, with the destination user.
         private DataSet _mappingDataSet
         {
             get { return mappingDataSet; }
@@ -46,12 +46,12 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
         }
 
-        // The current source list's root folder URL and title (.20's GatherSourceListInformation).
+        // The current source list's root folder URL and title (.FileImportSetup's GatherSourceListInformation).
         private string _serverRelativeURL = string.Empty;
         private string _listName = string.Empty;
         private string _folderRelativeURL = string.Empty;
 
-        // The result set and its list statistics under the names TaskRunnerCore.60 releases them by.
+        // The result set and its list statistics under the names TaskRunnerCore.ActivityTracking releases them by.
         private ExportProcessResult _exportProcessResult
         {
             get { return exportProcessResult; }

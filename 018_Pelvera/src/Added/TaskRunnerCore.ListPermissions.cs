@@ -1,7 +1,7 @@
-// What MetadataImporter.7 (the engine copy's list permission and role steps, built as TaskRunnerCore's: .26 calls its
+// What MetadataImporter.ListPermissions (the engine copy's list permission and role steps, built as TaskRunnerCore's: .MigratePermissions calls its
 // MigrateListPermissions) reads under the copy's names. Missing from the first commit: each name hands on to what the
 // engine already holds - the task (ExportConfig), the two lists and webs, the server-service clients, the user and role
-// mapping (.37, .29, .20), the activity row (.60) - and 032's role model (PermissionEntry = SPRoleDefinition).
+// mapping (.SystemUserMapping, .ListPermissionsCsom, .FileImportSetup), the activity row (.ActivityTracking) - and 032's role model (PermissionEntry = SPRoleDefinition).
 using System;
 using System.Collections.Generic;
 using Microsoft.SharePoint.Client;
@@ -65,7 +65,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// .26 loads an X86 (SharePoint 2007) source "with the system account" before it reads whether the list has its
+        /// .MigratePermissions loads an X86 (SharePoint 2007) source "with the system account" before it reads whether the list has its
         /// own role assignments. The one model's list has no second account to sign in with: HasUniqueRoleAssignments
         /// asks the server on each call through the connection's own account, so there is nothing to load first.
         /// </summary>
@@ -113,11 +113,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private SOM.SPMetadataRemoteUpdater ViewUpdater => _x64updater;
         private UserMappingSettings FieldsMappingPermissions => _permissionMappingSettings;
 
-        // Whether the source list has its own role assignments (.26 reads it before the step) and whether the run goes on.
+        // Whether the source list has its own role assignments (.MigratePermissions reads it before the step) and whether the run goes on.
         private bool isList { get => _listHasUniqueRole; set => _listHasUniqueRole = value; }
         private bool ErrorFlag => CanProceed;
 
-        // The activity row (.60 TrackImportProcess): its action, source and destination, result and status.
+        // The activity row (.ActivityTracking TrackImportProcess): its action, source and destination, result and status.
         private string logMessage { get => _actionName; set => _actionName = value; }
         private string sourceSiteUrl { get => _actionSourceBaseURL; set => _actionSourceBaseURL = value; }
         private string targetTitle { get => _actionDestinationItemName; set => _actionDestinationItemName = value; }
@@ -129,7 +129,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private void LogActionTakenForRole() => UpdateRunnerUI(_actionName, _index, UIUpdateState.Migration);
         private string ActionTaken() => _actionName;
 
-        // The user mapping (.37: mapped user, domain, e-mail) and its record (.20), the role mapping and creation (.29).
+        // The user mapping (.SystemUserMapping: mapped user, domain, e-mail) and its record (.FileImportSetup), the role mapping and creation (.ListPermissionsCsom).
         private bool ResolveMappedUser(string login, bool fromSource, ref string mappedLogin, ref string userType, ref string ruleName) => QueryMappedUser(login, fromSource, ref mappedLogin, ref userType, ref ruleName);
         private bool ResolveListedUser(string login, ref string mappedLogin, ref string userType) => QueryMappedDomain(login, ref mappedLogin, ref userType);
         private void ResolveDefaultUser(string ruleName, string login, ref string mappedLogin, ref string userType) => QueryEmailMapping(ruleName, login, ref mappedLogin, ref userType);
@@ -143,7 +143,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         private HttpRequestManager ClientContextFactory2 => _destinationRequestManager;
 
         /// <summary>
-        /// The copy's localized texts. Its user-type markers are the values the user mapping (.37) leaves when no mapping
+        /// The copy's localized texts. Its user-type markers are the values the user mapping (.SystemUserMapping) leaves when no mapping
         /// applies; its other texts are not in the first commit: each key stands for itself.
         /// </summary>
         private static class LocalizedMessage

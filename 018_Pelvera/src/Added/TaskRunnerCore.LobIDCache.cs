@@ -1,4 +1,4 @@
-// The cache of resolved business data (BDC) values that TaskRunnerCore.19's GetPropertyIDCompiledValue keeps, missing from
+// The cache of resolved business data (BDC) values that TaskRunnerCore.BusinessDataValues's GetPropertyIDCompiledValue keeps, missing from
 // the first commit: per text a column value was given as, the encoded key the server service resolved it to and the
 // external system details it came with, so each text is looked up on the service once per run.
 using System.Collections.Generic;

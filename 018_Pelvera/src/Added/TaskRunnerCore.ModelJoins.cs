@@ -1,8 +1,8 @@
 // TaskRunnerCore's steps in the form their callers hand them the program's web (032's SPWeb) where the step is written
-// over the client library's web of the same site: missing from the first commit. PrepareExport (.54) is called with the
-// destination web by .17 and .18, AssociateWorkflows (.47) with the destination list's web by .18; neither step reads
+// over the client library's web of the same site: missing from the first commit. PrepareExport (.PrepareExport) is called with the
+// destination web by .EnumerateList and .ProcessList, AssociateWorkflows (.AssociateWorkflows) with the destination list's web by .ProcessList; neither step reads
 // more of the web than the client context it opens, so each hands on with the same site's client web. UpdateNavigationLink
-// (.52, over the two webs) is called by .30 with the source and destination lists: it hands on with their webs.
+// (.TemplatesAndNavigation, over the two webs) is called by .CreateNewItem with the source and destination lists: it hands on with their webs.
 #if MAIN_TASKRUNNERCORE
 using System.Collections.Generic;
 

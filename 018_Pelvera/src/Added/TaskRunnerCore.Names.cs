@@ -2,18 +2,18 @@
 // hold (they were missing from it): the result and status codes the runner records an action with, the field type names
 // its rules compare with, the file system object type, the log modules and the version parser. They are nested in
 // TaskRunnerCore, where all their callers stand, so that they shadow nothing outside the runner. Codes follow the runner's
-// own literals: an action result below 0 is an error (TaskRunnerCore.60's TrackImportProcess), 1 a success (.24, .25),
-// and a status index is the object kind signed by the outcome (1 web, 2 list, 3 folder, 4 item: .17, .18, .24). Texts are
+// own literals: an action result below 0 is an error (TaskRunnerCore.ActivityTracking's TrackImportProcess), 1 a success (.FolderImport, .ListViews),
+// and a status index is the object kind signed by the outcome (1 web, 2 list, 3 folder, 4 item: .EnumerateList, .ProcessList, .FolderImport). Texts are
 // placeholders holding their own name, as in Constants.cs. Outside the runner: the content protocol the file members take
-// (ApplicationProtocolLayerType), the migration state of 042's runner (.2: TaskRunner.MigrationState) and the log level
-// .15 writes with (CriticalityEnum, in the logging model namespace .15 imports).
+// (ApplicationProtocolLayerType), the migration state of 042's runner (.ExportWeb: TaskRunner.MigrationState) and the log level
+// .ExportFolder writes with (CriticalityEnum, in the logging model namespace .ExportFolder imports).
 using System;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     public partial class TaskRunnerCore
     {
-        /// <summary>The column types .57's ValidateDataType and PrepareItemInternalRule compare a rule's type (a string)
+        /// <summary>The column types .UserColumnRules's ValidateDataType and PrepareItemInternalRule compare a rule's type (a string)
         /// with, in switch cases too: the field type names.</summary>
         internal static class FieldType
         {
@@ -35,13 +35,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public const string UserMulti = nameof(UserMulti);
         }
 
-        /// <summary>The type .42 gives the built-in check-out rules it adds to a query (MetadataSubRules takes it as text).</summary>
+        /// <summary>The type .Initialization gives the built-in check-out rules it adds to a query (MetadataSubRules takes it as text).</summary>
         internal static class BuiltInFieldType
         {
             public const string Boolean = nameof(Boolean);
         }
 
-        /// <summary>The action results of .30's folder/item import (as int into _actionResult and _actionStatusIndex).</summary>
+        /// <summary>The action results of .CreateNewItem's folder/item import (as int into _actionResult and _actionStatusIndex).</summary>
         internal enum ResultStatusIndex
         {
             ActionFailed = -1,
@@ -52,7 +52,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             ItemSucceeded = 4
         }
 
-        /// <summary>The action results .5's permission pass assigns to _actionResult: an error, and the failure to apply a
+        /// <summary>The action results .ItemPermissions's permission pass assigns to _actionResult: an error, and the failure to apply a
         /// role assignment (-5, the code the runner's permission failures carry).</summary>
         internal static class OperationStatus
         {
@@ -60,7 +60,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public const int Fatal = -5;
         }
 
-        /// <summary>The results .27 records a group creation with. A group that was not created is reported as
+        /// <summary>The results .UserGroups records a group creation with. A group that was not created is reported as
         /// Overwrite, an error result.</summary>
         internal enum TaskStatus
         {
@@ -68,7 +68,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             Overwrite = -1
         }
 
-        /// <summary>The results .28 records a user mapping or a list's permission copy with: a failure, and a success
+        /// <summary>The results .AssignPermissions records a user mapping or a list's permission copy with: a failure, and a success
         /// whose large-list remark is kept.</summary>
         internal enum ClientActionResult
         {
@@ -76,7 +76,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             SuccessLargeListError = 1
         }
 
-        /// <summary>The results .61's folder and item handlers record a failed folder or item creation with (ActionResult
+        /// <summary>The results .ExportControllers's folder and item handlers record a failed folder or item creation with (ActionResult
         /// is the runner's result property, which WebDetailsCache and the list caches set).</summary>
         internal static class ActionResults
         {
@@ -84,20 +84,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public const int ListItemCreationFailed = -1;
         }
 
-        /// <summary>The status index .61's folder handler records a failed folder with (a folder error).</summary>
+        /// <summary>The status index .ExportControllers's folder handler records a failed folder with (a folder error).</summary>
         internal static class ActionStatusIndex
         {
             public const int Error = -3;
         }
 
-        /// <summary>The file system object type .30 sets on the item it creates (0 a file, 1 a folder, as SharePoint's FSObjType).</summary>
+        /// <summary>The file system object type .CreateNewItem sets on the item it creates (0 a file, 1 a folder, as SharePoint's FSObjType).</summary>
         internal enum SPFileSystemObjectType
         {
             File = 0,
             Folder = 1
         }
 
-        /// <summary>The list templates .30 treats apart (the list's template number: ListType, SharePoint's list template ids).</summary>
+        /// <summary>The list templates .CreateNewItem treats apart (the list's template number: ListType, SharePoint's list template ids).</summary>
         internal static class SPListType
         {
             public const int GenericList = 100;
@@ -106,21 +106,21 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public const int IssueTracking = 1100;
         }
 
-        /// <summary>The internal names of the built-in fields .30 sets on the item it creates.</summary>
+        /// <summary>The internal names of the built-in fields .CreateNewItem sets on the item it creates.</summary>
         internal static class SPBuiltInFieldId
         {
             public const string Title = nameof(Title);
             public const string _CopySource_x0020_ = nameof(_CopySource_x0020_);
         }
 
-        /// <summary>The user ids .21 does not write as a file's author or editor (the system accounts).</summary>
+        /// <summary>The user ids .ImportFile does not write as a file's author or editor (the system accounts).</summary>
         internal static class SystemUsers
         {
             public const string SYSTEM = nameof(SYSTEM);
             public const string SYSTEM_Office365 = nameof(SYSTEM_Office365);
         }
 
-        /// <summary>The log modules .14 writes its trace, error and exception lines under.</summary>
+        /// <summary>The log modules .WriteListItem writes its trace, error and exception lines under.</summary>
         internal static class Reporter
         {
             public const string DebugLogModule = nameof(DebugLogModule);
@@ -128,13 +128,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public const string ExceptionLogModule = nameof(ExceptionLogModule);
         }
 
-        /// <summary>The log module .54 writes its errors under.</summary>
+        /// <summary>The log module .PrepareExport writes its errors under.</summary>
         internal static class LogType
         {
             public const string ERROR = nameof(ERROR);
         }
 
-        /// <summary>The messages .43 logs and the flag text it records for a missing metadata or batch file.</summary>
+        /// <summary>The messages .BeginExportProcess logs and the flag text it records for a missing metadata or batch file.</summary>
         internal static class ResourcestringManager
         {
             public const string VA704 = nameof(VA704);
@@ -142,7 +142,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             public const string VF73 = nameof(VF73);
         }
 
-        /// <summary>Reads the version labels of .19's version range (FileOptions.VersionStartRange/EndRange, "1", "2.5", ...)
+        /// <summary>Reads the version labels of .BusinessDataValues's version range (FileOptions.VersionStartRange/EndRange, "1", "2.5", ...)
         /// as versions, so that they compare by number; a label that is no version reads as 0.0.0.0.</summary>
         internal static class VersionHelper
         {
@@ -167,7 +167,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 namespace Pelvera.XPlica.Exporting
 {
-    /// <summary>The protocol a file's content is read or written through (.10 ReadFile, .12 OpenWriteStream, .22
+    /// <summary>The protocol a file's content is read or written through (.WriteFile ReadFile, .WorkflowFileRewrite OpenWriteStream, .ImportFolderItem
     /// GetContentStream): HTTP (Http, the same), HTTP 1.1 and WebDAV.</summary>
     public enum ApplicationProtocolLayerType
     {
@@ -186,7 +186,7 @@ namespace Pelvera.XPlica
 
     /// <summary>
     /// The runner that part 042 starts a task with (Pelvera.XPlica.TaskRunner); of it the first commit holds only the name,
-    /// and TaskRunnerCore.2 reads its nested MigrationState to record a feature's or web part page's migration. It is the
+    /// and TaskRunnerCore.ExportWeb reads its nested MigrationState to record a feature's or web part page's migration. It is the
     /// engine TaskRunnerCore under 042's name: its constructor takes the task and the sites' credentials and modes, and
     /// RunTask(Boolean) runs the task by its name between the TaskStarted and TaskCompleted events, reporting each status
     /// update as ProgressChanged.
@@ -224,14 +224,14 @@ namespace Pelvera.XPlica
 
 namespace Pelvera.Windows.Application.Logging.Model
 {
-    /// <summary>The level .15 writes its page and link migration log lines at.</summary>
+    /// <summary>The level .ExportFolder writes its page and link migration log lines at.</summary>
     public enum CriticalityEnum
     {
         Error,
         Warning
     }
 
-    /// <summary>The form of the error log .15 writes with (a message, its level, its values): handed to the foundation's
+    /// <summary>The form of the error log .ExportFolder writes with (a message, its level, its values): handed to the foundation's
     /// error log (part 017), the level in the function name's place.</summary>
     public static class CriticalityLogWriterExtensions
     {

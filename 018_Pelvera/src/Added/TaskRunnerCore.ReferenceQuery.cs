@@ -1,6 +1,6 @@
-// SetCAMLQueryString: the step .20's PrepareCAMLQuery takes for each reference column (the destination column and the
-// source value an existing destination item is matched by, .63 and TaskRunner.Core). Missing from the first commit.
-// Each column adds an equals condition, joined by And, through .20's simple and complex CAML builders; the query text is
+// SetCAMLQueryString: the step .FileImportSetup's PrepareCAMLQuery takes for each reference column (the destination column and the
+// source value an existing destination item is matched by, .MigrateWeb and TaskRunner.Core). Missing from the first commit.
+// Each column adds an equals condition, joined by And, through .FileImportSetup's simple and complex CAML builders; the query text is
 // left in _exportQuery, which the callers hand the destination folder's ItemExists/GetItemFromReference.
 #if MAIN_TASKRUNNERCORE
 using Pelvera.SharePoint.Remoting;

@@ -1,15 +1,15 @@
-// The migration rule checks of TaskRunnerCore.4.2 (PrepareListExport, PrepareFolderExport, PrepareFileExport,
-// PrepareListItemExport, ValidateMetadataRules), which the main version's partials call (.7, .15, .44, .45), joined to the
-// main version's rule table. Missing from the first commit, written from .4.2's calls:
+// The migration rule checks of TaskRunnerCore.RuleChecks (PrepareListExport, PrepareFolderExport, PrepareFileExport,
+// PrepareListItemExport, ValidateMetadataRules), which the main version's partials call (.DestinationAssociation, .ExportFolder, .ExportProcess, .InventoryProcess), joined to the
+// main version's rule table. Missing from the first commit, written from .RuleChecks's calls:
 // - its names for the main set's values: the task (_TaskDefinition = _taskSettings), the rule table and its row
-//   (CurrentRowTable = TaskRunnerCore15's _metadataRuleTable, currentRowTableSource = .59's _metadataRuleRow), the list
+//   (CurrentRowTable = TaskRunnerCore15's _metadataRuleTable, currentRowTableSource = .MetadataRuleRows's _metadataRuleRow), the list
 //   condition (listRuleExpression = TaskRunnerCore15's _migrationConditionQuery), and the folder and item conditions, which
 //   TaskRunnerCore15's PrepareMetadataRuleTableStructure builds through PrepareFolder/ItemMigrationQueryString;
 // - the object's values (init*BasicParameters) and the rule row's filling: SetMetaDataParameter hands the system values on
-//   to .59's CopyDefaultValueIntoMetadataRuleRow (the values the main rule table has no column for – users, time zone, the
-//   formatted dates, the count – are not written), FillRuleRow the folder's or file's own columns to .59's
+//   to .MetadataRuleRows's CopyDefaultValueIntoMetadataRuleRow (the values the main rule table has no column for – users, time zone, the
+//   formatted dates, the count – are not written), FillRuleRow the folder's or file's own columns to .MetadataRuleRows's
 //   CopyCustomColumnsIntoMetadataRuleRow, ChangeSystemValue the object's depth below its list's root folder;
-// - PrepareWebExport, which the main set calls (.44, .63) and .4.2 does not hold: the list check's steps for a web.
+// - PrepareWebExport, which the main set calls (.ExportProcess, .MigrateWeb) and .RuleChecks does not hold: the list check's steps for a web.
 // ErrorLogger is the program's active error log (017's ErrorLog).
 using System;
 using System.Collections.Generic;
@@ -23,7 +23,7 @@ using VL = Pelvera.XPlica.Exporting.XPlicaListManagement15;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
-    /// <summary>The cache user .4.2's runner declares itself; its cache (the constructor's) is in the part set aside.</summary>
+    /// <summary>The cache user .RuleChecks's runner declares itself; its cache (the constructor's) is in the part set aside.</summary>
     public interface ICacheConsumer
     {
     }

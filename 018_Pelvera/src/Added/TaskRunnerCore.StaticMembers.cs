@@ -1,12 +1,12 @@
 // Static members that the main version's TaskRunnerCore partial files read and that the first commit does not hold (they
-// were missing from it): the constants of the file/folder metadata pass (.32), the task type names that .24 and .45 compare
-// the task's type with, and the log module and category codes of .19. Texts are placeholders holding their own name, as in
+// were missing from it): the constants of the file/folder metadata pass (.MetadataValues), the task type names that .FolderImport and .InventoryProcess compare
+// the task's type with, and the log module and category codes of .BusinessDataValues. Texts are placeholders holding their own name, as in
 // Constants.cs; only the members whose name states their value (EmptyString, ZeroString, ZeroVersion, ValueMinus800) carry it.
 namespace Pelvera.XPlica.Exporting
 {
     public static partial class Constants
     {
-        // .32 UpdateMetadataValues: the version and size reported for a file whose values could not be set, the empty
+        // .MetadataValues UpdateMetadataValues: the version and size reported for a file whose values could not be set, the empty
         // remarks, and the action result of a failed metadata update.
         public const string EmptyString = "";
         public const string ZeroString = "0";
@@ -20,7 +20,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     internal static partial class ConstantsApp
     {
-        // .32: the action status texts and the log lines of the metadata pass.
+        // .MetadataValues: the action status texts and the log lines of the metadata pass.
         public const string ActionStatusCompleted = nameof(ActionStatusCompleted);
         public const string ActionStatusError = nameof(ActionStatusError);
         public const string FILECHECKINFAILED = nameof(FILECHECKINFAILED);
@@ -34,8 +34,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     }
 
     /// <summary>
-    /// The task type names the runner compares the task's type (a string, TaskSettings.TaskType) with, whole (.24, .45) or
-    /// as its prefix (.45: every list management task type starts with ListManagement). Within the runner's namespace this
+    /// The task type names the runner compares the task's type (a string, TaskSettings.TaskType) with, whole (.FolderImport, .InventoryProcess) or
+    /// as its prefix (.InventoryProcess: every list management task type starts with ListManagement). Within the runner's namespace this
     /// name stands before 035's TaskType enum of the export allowance, which no file of this namespace reads.
     /// </summary>
     internal static class TaskType
@@ -49,7 +49,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
     internal static partial class LogCategory
     {
-        // .19 reads these categories by their code and takes the text with GetValue (below).
+        // .BusinessDataValues reads these categories by their code and takes the text with GetValue (below).
         public const Pelvera.Windows.Application.Logging.LogCategory C = Pelvera.Windows.Application.Logging.LogCategory.C;
         public const Pelvera.Windows.Application.Logging.LogCategory E = Pelvera.Windows.Application.Logging.LogCategory.E;
         public const Pelvera.Windows.Application.Logging.LogCategory F = Pelvera.Windows.Application.Logging.LogCategory.F;
@@ -61,10 +61,10 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 namespace Pelvera.Windows.Application.Logging
 {
-    /// <summary>The log modules .19 writes its error log lines under (by code).</summary>
+    /// <summary>The log modules .BusinessDataValues writes its error log lines under (by code).</summary>
     internal enum LogModule { HU, MH, PR }
 
-    /// <summary>The log categories .19 writes its error log lines under (by code).</summary>
+    /// <summary>The log categories .BusinessDataValues writes its error log lines under (by code).</summary>
     internal enum LogCategory { C, E, F, G, HC, X, Y }
 
     internal static class LogCodeValues
@@ -79,7 +79,7 @@ namespace Pelvera.Windows.Application.Logging
 namespace Pelvera.XPlica.Exporting.XPlicaListManagement15
 {
     /// <summary>
-    /// The kind of a list's root folder, as .32 compares the destination list's RootFolderType with it: a plain list, a
+    /// The kind of a list's root folder, as .MetadataValues compares the destination list's RootFolderType with it: a plain list, a
     /// document library or a form library (XML forms).
     /// </summary>
     public enum FolderType

@@ -1,9 +1,9 @@
 // Small steps and names of TaskRunnerCore that the main version's partial files call and that the first commit does not
-// hold (missing from it): the object type the item import sets on a new item (.29, .30, .31), the creation and update of a
-// role definition on the destination (.27, .29), the library settings save
-// under the name .54/.55 call it by (TaskRunnerCore.64's SaveLibrarySettings), the constants .10, .37 and .2 read, the
-// culture date parser .33 reads a default date with, the workflow restriction types .49 sets, and
-// the bulk columns and folder condition that .60 and .58 write to the activity log and the qualified query.
+// hold (missing from it): the object type the item import sets on a new item (.ListPermissionsCsom, .CreateNewItem, .UpdateItems), the creation and update of a
+// role definition on the destination (.UserGroups, .ListPermissionsCsom), the library settings save
+// under the name .PrepareExport/.RunTask call it by (TaskRunnerCore.LibrarySettingsAndLogs's SaveLibrarySettings), the constants .WriteFile, .SystemUserMapping and .ExportWeb read, the
+// culture date parser .ColumnValues reads a default date with, the workflow restriction types .WorkflowDefinitions2013 sets, and
+// the bulk columns and folder condition that .ActivityTracking and .IncrementalRules write to the activity log and the qualified query.
 using Pelvera.SharePoint.Remoting;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
@@ -20,7 +20,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             SetFSObjType(item, objectType.ToString(System.Globalization.CultureInfo.InvariantCulture));
         }
 
-        /// <summary>The same with the type as the text .29 and .31 hand in.</summary>
+        /// <summary>The same with the type as the text .ListPermissionsCsom and .UpdateItems hand in.</summary>
         private void SetFSObjType(SPListItem item, string objectType)
         {
             if (item != null)
@@ -29,7 +29,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
         }
 
-        /// <summary>Creates the source role definition on the destination site (.27 MigrateRole, .29 for a role a mapping
+        /// <summary>Creates the source role definition on the destination site (.UserGroups MigrateRole, .ListPermissionsCsom for a role a mapping
         /// needs): through SOAP before SharePoint 2010, through CSOM from 2010 on, as 032's own requests choose.</summary>
         private void CreateRole(SPRoleDefinition sourceRole)
         {
@@ -50,7 +50,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>Gives the destination's role definition of the same name the source role's description and
-        /// permissions (.27 MigrateRole, unless existing roles are to be ignored).</summary>
+        /// permissions (.UserGroups MigrateRole, unless existing roles are to be ignored).</summary>
         private void UpdateRole(SPRoleDefinition sourceRole, SPRoleDefinition destinationRole)
         {
             string errorMessage = string.Empty;
@@ -75,22 +75,22 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             SaveLibrarySettings();
         }
 
-        // The messages .10 logs a file's export eligibility with (placeholders holding their own name, as in Constants.cs).
+        // The messages .WriteFile logs a file's export eligibility with (placeholders holding their own name, as in Constants.cs).
         private const string ExportFileMessage = nameof(ExportFileMessage);
         private const string ZeroKBExportMessage = nameof(ZeroKBExportMessage);
 
-        // The system columns .37 looks the mapped created-by and modified-by columns up by in the list cache.
+        // The system columns .SystemUserMapping looks the mapped created-by and modified-by columns up by in the list cache.
         private const string sActualCreatedBy = nameof(sActualCreatedBy);
         private const string sActualModifiedBy = nameof(sActualModifiedBy);
 
-        /// <summary>The names .37 reports a system user it could not set under.</summary>
+        /// <summary>The names .SystemUserMapping reports a system user it could not set under.</summary>
         internal static class CONSTSystemUserUpdateOptions
         {
             public const string CreatedByOption = nameof(CreatedByOption);
             public const string ModifiedByOption = nameof(ModifiedByOption);
         }
 
-        /// <summary>Reads a date written in the given culture's format (.33: a column's default date, in the list's locale).</summary>
+        /// <summary>Reads a date written in the given culture's format (.ColumnValues: a column's default date, in the list's locale).</summary>
         internal static class StringUtility
         {
             public static System.DateTime ParseDateUsingCulture(string value, System.Globalization.CultureInfo culture)
@@ -99,7 +99,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
         }
 
-        /// <summary>The object types .49 restricts a workflow definition to (CSOM's WorkflowDefinition.RestrictToType values).</summary>
+        /// <summary>The object types .WorkflowDefinitions2013 restricts a workflow definition to (CSOM's WorkflowDefinition.RestrictToType values).</summary>
         internal static class WorkflowRestrictTypes
         {
             public static string SiteType()
@@ -113,20 +113,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
         }
 
-        /// <summary>The file types .2 treats apart (the extension without its dot, as 032's SPFile.FileType holds it).</summary>
+        /// <summary>The file types .ExportWeb treats apart (the extension without its dot, as 032's SPFile.FileType holds it).</summary>
         internal static class SPFileExtensions
         {
             public const string Aspx = "aspx";
         }
 
-        // The bulk migration columns of .60's activity log line; no file of the main version sets them, so they stay empty.
+        // The bulk migration columns of .ActivityTracking's activity log line; no file of the main version sets them, so they stay empty.
         private string _bulkSourcePort = string.Empty;
         private string _bulkDestinationPort = string.Empty;
         private string _bulkStoragePath = string.Empty;
         private string _bulkExportLog = string.Empty;
         private string _bulkImportLog = string.Empty;
 
-        // The folder condition of the current query (.58 keeps it as the last qualified folder query), as _itemConditionQuery
+        // The folder condition of the current query (.IncrementalRules keeps it as the last qualified folder query), as _itemConditionQuery
         // is the item one.
         private string _folderConditionQuery = string.Empty;
     }

@@ -1,4 +1,4 @@
-// The keys under which the runner reads a user's properties (.37: account, user name/e-mail, display name, id), handed
+// The keys under which the runner reads a user's properties (.SystemUserMapping: account, user name/e-mail, display name, id), handed
 // to the web's GetUserProperties (Added/SPWeb.Runner.cs), which fills them: missing from the first commit, where the
 // keys are private constants of the runner (Added/TaskRunnerCore.Constants.cs).
 namespace Pelvera.XPlica.Exporting.ProcessManagement

@@ -1,6 +1,6 @@
-// TaskRunnerCore.EnableWorkflowFeature (missing from the first commit): .53's CreateUnavailableWorkflows hands it each
+// TaskRunnerCore.EnableWorkflowFeature (missing from the first commit): .PauseWorkflows's CreateUnavailableWorkflows hands it each
 // source workflow whose template the destination lacks or that the source's template map does not hold, before the
-// workflows are associated (.18). A template the destination has is associated under the destination's own name; one it
+// workflows are associated (.ProcessList). A template the destination has is associated under the destination's own name; one it
 // lacks gets the feature of that id activated (in the site collection for site workflows, else in the web) through the
 // server service where the run reaches the destination through it, else through the client object model. A workflow
 // whose template can't be made available goes into processedDetails, which the caller drops from those it associates.

@@ -1,13 +1,13 @@
 // Members the main version's TaskRunnerCore partials read and no file of the first commit holds (missing from the first
-// commit): SPServerVersion with SPVersion.GetServerVersion() (.21 compares the destination server with SharePoint 2010
-// and 2013 before it updates system metadata); the runner's ActionResult property, which WebDetailsCache sets (.61's
-// result constants are TaskRunnerCore.ActionResults, Names.cs); GetApprovalText (.22, .31: the inverse of _CoUpU's
-// SetContentApprovalStatus); the main version's CanAllowToImport (.21, .22, .25, .31; the non-partial copy
-// Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.cs holds another version's); GetMetadataRowForFile (.23,
-// .31: the file form of .22's GetMetadataRowForFolder); BeginDocumentVersioning (.21, .22: the check-out that
-// EndDocumentVersioning's check-in closes); the author field's internal name .44 writes back (ItemField);
-// and the placeholders, holding their own names (BUILD.md: hidden strings), for the workflow definition scopes .49 sets
-// (WorkflowRestrictScopes, beside WorkflowRestrictTypes in TaskRunnerCore.Steps.cs) and .57's reference-column suffix
+// commit): SPServerVersion with SPVersion.GetServerVersion() (.ImportFile compares the destination server with SharePoint 2010
+// and 2013 before it updates system metadata); the runner's ActionResult property, which WebDetailsCache sets (.ExportControllers's
+// result constants are TaskRunnerCore.ActionResults, Names.cs); GetApprovalText (.ImportFolderItem, .UpdateItems: the inverse of _CoUpU's
+// SetContentApprovalStatus); the main version's CanAllowToImport (.ImportFile, .ImportFolderItem, .ListViews, .UpdateItems; the non-partial copy
+// Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.cs holds another version's); GetMetadataRowForFile (.CreateSiteAndFolders,
+// .UpdateItems: the file form of .ImportFolderItem's GetMetadataRowForFolder); BeginDocumentVersioning (.ImportFile, .ImportFolderItem: the check-out that
+// EndDocumentVersioning's check-in closes); the author field's internal name .ExportProcess writes back (ItemField);
+// and the placeholders, holding their own names (BUILD.md: hidden strings), for the workflow definition scopes .WorkflowDefinitions2013 sets
+// (WorkflowRestrictScopes, beside WorkflowRestrictTypes in TaskRunnerCore.Steps.cs) and .UserColumnRules's reference-column suffix
 // (StringExtension).
 using System;
 using System.Collections.Generic;
@@ -34,7 +34,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         public static SPServerVersion GetServerVersion(this SPVersion version) => (SPServerVersion)(int)version.Family;
     }
 
-    /// <summary>The suffix .57 gives a reference column's display name in a migration rule row.</summary>
+    /// <summary>The suffix .UserColumnRules gives a reference column's display name in a migration rule row.</summary>
     internal static partial class StringExtension
     {
         public const string REFERENCE_IDENTIFIER = nameof(REFERENCE_IDENTIFIER);
@@ -50,7 +50,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// The text of a content approval status that replaces the status smart tag of the approval comment (.22, .31): the
+        /// The text of a content approval status that replaces the status smart tag of the approval comment (.ImportFolderItem, .UpdateItems): the
         /// name the list's status table gives it (SPList.History(): name to DMSApprovalStatus, as SetContentApprovalStatus
         /// reads it), else the status's own name.
         /// </summary>
@@ -84,9 +84,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 #if MAIN_TASKRUNNERCORE
         /// <summary>
-        /// True when the current item must not be imported (.21, .22, .25, .31 then mark it cancelled with -10): its metadata
+        /// True when the current item must not be imported (.ImportFile, .ImportFolderItem, .ListViews, .UpdateItems then mark it cancelled with -10): its metadata
         /// could not be taken over (extraction, author/editor, dates or content type failed) and the task does not continue
-        /// with metadata warnings. A system-user or mandatory-field error is reported apart (.25).
+        /// with metadata warnings. A system-user or mandatory-field error is reported apart (.ListViews).
         /// </summary>
         private bool CanAllowToImport
         {
@@ -99,9 +99,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// Begins a new version of an existing destination file before its content is written (.21, .22): checks it out, so
-        /// that EndDocumentVersioning's check-in (.22) ends the version. A failed check-out leaves its text in
-        /// _actionRemarks (CheckOut, .24); exceptions are logged and return false.
+        /// Begins a new version of an existing destination file before its content is written (.ImportFile, .ImportFolderItem): checks it out, so
+        /// that EndDocumentVersioning's check-in (.ImportFolderItem) ends the version. A failed check-out leaves its text in
+        /// _actionRemarks (CheckOut, .FolderImport); exceptions are logged and return false.
         /// </summary>
         private bool BeginDocumentVersioning(SPFile file)
         {
@@ -119,7 +119,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// The metadata lookup rows of a file (.23, .31), as GetMetadataRowForFolder (.22) finds a folder's: with a batch file
+        /// The metadata lookup rows of a file (.CreateSiteAndFolders, .UpdateItems), as GetMetadataRowForFolder (.ImportFolderItem) finds a folder's: with a batch file
         /// as the lookup its first row always applies, else the rows whose file path is the file's. Null when there is no
         /// table or on error.
         /// </summary>
@@ -148,13 +148,13 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 #endif
 
-        /// <summary>The internal names of the item fields .44 writes back on an item (MapItemField): its author.</summary>
+        /// <summary>The internal names of the item fields .ExportProcess writes back on an item (MapItemField): its author.</summary>
         internal static class ItemField
         {
             public const string CreatedBy = "Author";
         }
 
-        /// <summary>The scopes .49 restricts a 2013 workflow definition to (its RestrictToScope property).</summary>
+        /// <summary>The scopes .WorkflowDefinitions2013 restricts a 2013 workflow definition to (its RestrictToScope property).</summary>
         internal static class WorkflowRestrictScopes
         {
             public static string SharedScope()

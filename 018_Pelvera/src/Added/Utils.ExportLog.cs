@@ -1,5 +1,5 @@
-// The helper TaskRunnerCore.53 names its log entries by (Utils.GetExportLogPath(), missing from the first commit): the
-// workflow steps of .53 write their failures to the active error log under the path of that log.
+// The helper TaskRunnerCore.PauseWorkflows names its log entries by (Utils.GetExportLogPath(), missing from the first commit): the
+// workflow steps of .PauseWorkflows write their failures to the active error log under the path of that log.
 using Pelvera.Windows.Application.Logging;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement

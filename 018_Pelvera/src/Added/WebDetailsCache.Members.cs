@@ -1,5 +1,5 @@
 // What WebDetailsCache (ProcessManagement/WebDetailsCache.cs, the site-column cache the runner builds per web pair,
-// TaskRunnerCore.54, and resets after an import, .18) uses beside its fields (WebDetailsCache.Fields.cs), missing from the
+// TaskRunnerCore.PrepareExport, and resets after an import, .ProcessList) uses beside its fields (WebDetailsCache.Fields.cs), missing from the
 // first commit: the access level of a web it tests, the codes it records an action result with, its texts
 // (the table LanguageFile, placeholders holding their own name as in Constants.cs), the routing settings it sets on the
 // field creator under the names of its own version, and the server-service call it creates site columns with.

@@ -1,5 +1,5 @@
-// The other halves of LookupStructure and WebPartManager (TaskRunnerCore.62 holds their properties): the fields and
-// properties that .62 reads and no file of the first commit declares.
+// The other halves of LookupStructure and WebPartManager (TaskRunnerCore.NestedTypes holds their properties): the fields and
+// properties that .NestedTypes reads and no file of the first commit declares.
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     public partial class LookupStructure

@@ -1,5 +1,5 @@
 // The web part copy of a list form page or of a page file (part 032's SPList.CreateWebPart and SPFile.CreateWebPart)
-// under the names TaskRunnerCore.3 calls it by: missing from the first commit. 032 copies the web parts and points a
+// under the names TaskRunnerCore.ListWebParts calls it by: missing from the first commit. 032 copies the web parts and points a
 // source list's references at the target list of the same title itself; the runner reads what could not be copied as
 // one remark a line (the messages 032 returns), and the GUID pairs and term set ids it keeps by ref stay as they are.
 using System;

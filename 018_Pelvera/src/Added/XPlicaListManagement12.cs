@@ -217,7 +217,7 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         public string PropertyFieldKey;
         [XmlElement]
         public string EncodedPropertyFieldKey;
-        // The record's secondary fields and values (036's SecondaryBdcValues; .19 sets each on the matching BDC field).
+        // The record's secondary fields and values (036's SecondaryBdcValues; .BusinessDataValues sets each on the matching BDC field).
         [XmlArray("SecondaryBdcValues"), XmlArrayItem("BdcValue")]
         public System.Collections.Generic.List<SecondaryBdcDetails> SecondaryBdcValues = new System.Collections.Generic.List<SecondaryBdcDetails>();
     }
@@ -270,7 +270,7 @@ namespace Pelvera.XPlica.Exporting.XPlicaListManagement12
         Draft,
         [XmlEnum(Name = "Scheduled")]
         Scheduled,
-        // No status to set: the runner (.40) leaves the item's status as the library gives it. The service is never sent it.
+        // No status to set: the runner (.PersistSystemData) leaves the item's status as the library gives it. The service is never sent it.
         [XmlIgnore]
         NoStatus,
         // The names 023's list updater engine (TaskRunnerCore) gives these statuses; never sent under these names.

@@ -1,4 +1,4 @@
-// What SPFeatureReader (.2 turns the ids of a web's features into display names with it) reads and that no file of the
+// What SPFeatureReader (.ExportWeb turns the ids of a web's features into display names with it) reads and that no file of the
 // first commit holds (missing from the first commit): the metadata file reader's paged members under FileInfoFetcher (035's
 // FileInfoFetcher has the sheet and encoding helpers only; the task wizard, 027, reads the same four members), written
 // from their callers - IsValidMetadataTable(path, sheet, flag) loads a file and says whether it holds a table,

@@ -1,8 +1,8 @@
 // Members of the one model (032's SPWeb, SPList, SPFile) that the engine's main partials call under other versions' names
-// and that no file of the first commit holds (missing from the first commit), written from their callers: .2's web part
+// and that no file of the first commit holds (missing from the first commit), written from their callers: .ExportWeb's web part
 // passes (ModifyWebPartProperties on a list's pages and forms and on a file, ModifyPageWebParts on a web's home page, over
-// 032's CreateWebPart) and its top-link gate (IsMasterPage), .7's sub web creation (WebTemplateSampleWebURL,
-// ConvertURLFromServerToDefault), .10's dropped page cache (DeleteCachedFile) and .11's workflow tracking (TrackWorkflow).
+// 032's CreateWebPart) and its top-link gate (IsMasterPage), .DestinationAssociation's sub web creation (WebTemplateSampleWebURL,
+// ConvertURLFromServerToDefault), .WriteFile's dropped page cache (DeleteCachedFile) and .WorkflowConfigFiles's workflow tracking (TrackWorkflow).
 using System;
 using System.Collections.Generic;
 using System.Xml;
@@ -17,29 +17,29 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         extension(SPWeb web)
         {
             /// <summary>Whether the web takes its top link bar from its parent (shared navigation): such a web keeps no top
-            /// links of its own (.2 gathers top links only for the others).</summary>
+            /// links of its own (.ExportWeb gathers top links only for the others).</summary>
             public bool IsMasterPage => web.UseSharedNavigation;
 
             /// <summary>The URL of the sample web the web's template was made from. The one model records no such web for a
-            /// web (032 reads a web's template by name only), so it is not known: empty, and .7 creates the sub web from the
+            /// web (032 reads a web's template by name only), so it is not known: empty, and .DestinationAssociation creates the sub web from the
             /// template alone.</summary>
             public string WebTemplateSampleWebURL => string.Empty;
         }
 
-        /// <summary>Brings the web's URL to the server's default form before the updater is built on it (.7). 032's web is
+        /// <summary>Brings the web's URL to the server's default form before the updater is built on it (.DestinationAssociation). 032's web is
         /// addressed by the URL its connection was opened with, which is the form the updater takes: nothing to convert.</summary>
         public static void ConvertURLFromServerToDefault(this SPWeb web, Model.FillInFieldAppendType appendType)
         {
         }
 
-        /// <summary>Drops the run's cached copy of a page that was just imported (.10, base template 117). The one model
+        /// <summary>Drops the run's cached copy of a page that was just imported (.WriteFile, base template 117). The one model
         /// reads a web's files from the server on every request (CachedUrlRequestHandler keeps no copy): nothing to drop.</summary>
         public static void DeleteCachedFile(this SPWeb web, string fileUrl)
         {
         }
 
         /// <summary>Records the workflow definition (markup, rules and version) imported to the target file and hands back the
-        /// record for .11's debug log. No service of the one model keeps such records on the server, so only the record is
+        /// record for .WorkflowConfigFiles's debug log. No service of the one model keeps such records on the server, so only the record is
         /// made.</summary>
         public static string TrackWorkflow(this SPWeb web, string sourceXoml, string targetXoml, string sourceRules, string targetFile, string version)
             => string.Format("{0}/{1}: {2}, markup {3} -> {4} characters, rules {5} characters", web.Url, targetFile, version,

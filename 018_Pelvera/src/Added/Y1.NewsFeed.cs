@@ -1,8 +1,8 @@
-// The posts and replies of a site newsfeed list (list feature 544) as .4 (ExportListItem) migrates them, which no file of
+// The posts and replies of a site newsfeed list (list feature 544) as .ExportListItem (ExportListItem) migrates them, which no file of
 // the first commit holds (missing from the first commit), written from their caller onto the one model: a post or a
 // reply is an item of the destination feed list. GetPostNoteData creates the destination post and hands back its thread
-// id, whose second-to-last '.' part is the post's item id (.4 reads it so and then writes the post's values through the
-// item of that id); PostChildItem creates a reply under that post (.4 takes the next item id for it).
+// id, whose second-to-last '.' part is the post's item id (.ExportListItem reads it so and then writes the post's values through the
+// item of that id); PostChildItem creates a reply under that post (.ExportListItem takes the next item id for it).
 using System;
 using Pelvera.SharePoint.Remoting;
 using Pelvera.Windows.Application.Logging;

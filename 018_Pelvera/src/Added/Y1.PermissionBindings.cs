@@ -1,4 +1,4 @@
-// The permission bindings a source folder or file hands to the permission handler (.6 BreakRoleInheritance: the handler
+// The permission bindings a source folder or file hands to the permission handler (.ObjectPermissions BreakRoleInheritance: the handler
 // subscribes its MigratePermissions to the object's FormPermissionBindingsRetrieved and does its work when the object's
 // role assignments are retrieved). Another version's remote object raised that event; no file of the first commit holds
 // it (missing from the first commit). On the one model the bindings are the role assignments of the folder's or file's

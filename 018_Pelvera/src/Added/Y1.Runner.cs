@@ -1,7 +1,7 @@
 // Members of the main version's TaskRunnerCore that its partials and request handlers call and that no file of the first
 // commit holds for the one model (missing from the first commit), written from their callers (TaskRunner.Core.cs's
 // attachments as files hand ImportFile the source's modified time): TaskRunnerCore.cs's area and permission
-// handlers (MigrateSubArea, MigrateUser), .4 (InitializeListItemExport) and .10 (ImportFile from a stream).
+// handlers (MigrateSubArea, MigrateUser), .ExportListItem (InitializeListItemExport) and .WriteFile (ImportFile from a stream).
 #if MAIN_TASKRUNNERCORE
 using System;
 using System.IO;
@@ -15,7 +15,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     {
         public partial class PermissionsRequestHandler
         {
-            /// <summary>Assigns a source item's role assignments (its permission bindings, .6) to the destination item the
+            /// <summary>Assigns a source item's role assignments (its permission bindings, .ObjectPermissions) to the destination item the
             /// handler holds, one by one, as the item's roles are assigned (OnAssignRole).</summary>
             public void MigratePermissions(object sender, System.Collections.Generic.List<Csom.RoleAssignment> bindings)
             {

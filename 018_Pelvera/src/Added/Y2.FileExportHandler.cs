@@ -1,6 +1,6 @@
-// The export handler of a document library's files (TaskRunnerCore.cs creates it for document libraries, .15's
+// The export handler of a document library's files (TaskRunnerCore.cs creates it for document libraries, .ExportFolder's
 // EnumerateFiles queues it through GenericRequestHandler<FileExportHandler>). Missing from the first commit: its
-// siblings FolderExportHandler and ItemExportHandler (.61) stand, this one does not. Written after ItemExportHandler:
+// siblings FolderExportHandler and ItemExportHandler (.ExportControllers) stand, this one does not. Written after ItemExportHandler:
 // each result that is not a folder (folders go to FolderExportHandler) becomes the source list's item - from the item
 // XML on premises, from the item's values online - and is exported as a document through the runner's ExportFile (the
 // file counterpart of ExportListItem: its versions, then the current file).

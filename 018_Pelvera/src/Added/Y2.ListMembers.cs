@@ -1,5 +1,5 @@
 // Members of the run's list (IXPlicaList, over 032's SPList) that the main version's TaskRunnerCore partials call and no
-// file of the first commit holds: .22 (UserOption), .15 (MajorVersion_Plus_1), .18 (GetListSchema/SetListSchema, over
+// file of the first commit holds: .ImportFolderItem (UserOption), .ExportFolder (MajorVersion_Plus_1), .ProcessList (GetListSchema/SetListSchema, over
 // ListSchemaObject = 032's Schema.ListUpdateSchema, csproj alias). The list settings are read and written through 032's
 // definition service (ServiceManagement.SPDefinitionManager.UpdateList), as 032's own list copy does.
 using Pelvera.SharePoint.Remoting;
@@ -11,12 +11,12 @@ namespace Pelvera.XPlica.Exporting
 {
     internal static class Y2ListMembers
     {
-        /// <summary>How the list's user values are resolved (.22 sets it on a routed destination list, as .17/.18 do with
+        /// <summary>How the list's user values are resolved (.ImportFolderItem sets it on a routed destination list, as .EnumerateList/.ProcessList do with
         /// SetNTNameQueryType).</summary>
         public static void UserOption(this IXPlicaList list, UserIDQueryType queryType) => list.List.UserValueType = queryType;
 
         /// <summary>
-        /// The list's current settings (.18 reads them for a portal library and writes them back). The one model's list
+        /// The list's current settings (.ProcessList reads them for a portal library and writes them back). The one model's list
         /// schema carries the settings 032's definition service updates; the property name the caller passes (the
         /// document template URL) has no place in it, so the schema is the list's settings as they stand.
         /// </summary>
@@ -39,7 +39,7 @@ namespace Pelvera.XPlica.Exporting
         }
 
         /// <summary>
-        /// Raises the list's major version limit by one (.15: the pages libraries of a web this run created, whose
+        /// Raises the list's major version limit by one (.ExportFolder: the pages libraries of a web this run created, whose
         /// template pages already hold a version, so the migrated versions all stay). An unlimited list (limit 0) keeps
         /// every version already and is left as it is.
         /// </summary>

@@ -1,7 +1,7 @@
 // Folder, list and column members the main version's TaskRunnerCore partials call and no file of the first commit holds
-// (missing from it): .15 (SPFolder.HasUniqueRoleAssignments - the source folder's own permissions decide how the
-// destination folder's inheritance is broken, as .10 passes SPFile.HasUniqueRoleAssignments; SPList.GetPageHtml - the
-// list page whose linked root pages are migrated), .23 (a column's source header and source internal name). Each
+// (missing from it): .ExportFolder (SPFolder.HasUniqueRoleAssignments - the source folder's own permissions decide how the
+// destination folder's inheritance is broken, as .WriteFile passes SPFile.HasUniqueRoleAssignments; SPList.GetPageHtml - the
+// list page whose linked root pages are migrated), .CreateSiteAndFolders (a column's source header and source internal name). Each
 // hands on to what 032's SPFolder/SPList/SPWeb and the list cache's column class already do.
 using System;
 using System.IO;
@@ -56,20 +56,20 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// Changes the web's template (.44, when the destination web's template differs from the source's): true when it
+        /// Changes the web's template (.ExportProcess, when the destination web's template differs from the source's): true when it
         /// was changed. SharePoint applies a template only to a web being created, and neither 032's web nor its services
-        /// offer a change in place, so the template stands as it is (false: .44 then records no change).
+        /// offer a change in place, so the template stands as it is (false: .ExportProcess then records no change).
         /// </summary>
         public static bool UpdateTemplate(this SPWeb web, string templateName, string title) => false;
 
         /// <summary>
-        /// The header a metadata source names the column by (.23: a required column with none, and no value from the
+        /// The header a metadata source names the column by (.CreateSiteAndFolders: a required column with none, and no value from the
         /// list cache, gets its default). The one model reads columns from SharePoint only; no source header stands
         /// behind them, so it is empty.
         /// </summary>
         public static string SourceColumnHeader(this __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 remoteField) => string.Empty;
 
-        /// <summary>The internal name of the source column that fills this column (.23): the list cache registers the
+        /// <summary>The internal name of the source column that fills this column (.CreateSiteAndFolders): the list cache registers the
         /// destination column itself under its own internal name.</summary>
         public static string SourceInternalColumnName(this __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 remoteField) => remoteField.Field.InternalName;
     }

@@ -1,9 +1,9 @@
-// The item and folder rules as a CAML query (TaskRunnerCore .15's EnumerateFiles, .16's EnumerateFolders and
+// The item and folder rules as a CAML query (TaskRunnerCore .ExportFolder's EnumerateFiles, .MigrateList's EnumerateFolders and
 // EnumerateListItems: PrepareMigrationRules, then CreateCAMLQuery, whose query is left in _exportQuery; when
 // isDataTableConditionCheckNeeded is set the callers drop the query and the rules are checked on the rule table).
-// .57 walks the prepared rules too. Missing from the first commit (no file of any version holds them under these
+// .UserColumnRules walks the prepared rules too. Missing from the first commit (no file of any version holds them under these
 // names). Built from the main version's own pieces: each rule is split into relation, column, type, operator and value
-// by CAMLSettings.GetCAMLProperties against the list's columns, and joined into one condition by .20's simple and
+// by CAMLSettings.GetCAMLProperties against the list's columns, and joined into one condition by .FileImportSetup's simple and
 // complex CAML builders (the ones its reference query uses). A rule those pieces cannot put into CAML (no column of the
 // list, an operator they do not know) leaves the whole check to the rule table.
 #if MAIN_TASKRUNNERCORE
@@ -18,7 +18,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
     public partial class TaskRunnerCore
     {
-        /// <summary>The task's rules as the query builders take them: a list of their own (the callers and .57 rewrite the
+        /// <summary>The task's rules as the query builders take them: a list of their own (the callers and .UserColumnRules rewrite the
         /// rules' texts, not the task's list), without empty entries, in the task's order.</summary>
         private List<MigrationRules> PrepareMigrationRules(List<MigrationRules> rules)
         {

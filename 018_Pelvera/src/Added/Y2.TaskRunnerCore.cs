@@ -15,8 +15,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     public partial class TaskRunnerCore
     {
         /// <summary>
-        /// .15 writes a discussion board folder's parent again after its dates are set, "forced" so the write carries
-        /// them. The main form (.40) writes the folder's system data whenever it runs (it skips nothing a flag could
+        /// .ExportFolder writes a discussion board folder's parent again after its dates are set, "forced" so the write carries
+        /// them. The main form (.PersistSystemData) writes the folder's system data whenever it runs (it skips nothing a flag could
         /// force), so both forms are one.
         /// </summary>
         private bool PersistSystemData(XPlicaFolder targetFolder, bool force)
@@ -25,7 +25,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// Before a file is imported (.10, .21, .22): the file's import is prepared as its list item's is (.25's
+        /// Before a file is imported (.WriteFile, .ImportFile, .ImportFolderItem): the file's import is prepared as its list item's is (.ListViews's
         /// PrepareListItemImport: action fields, existing version, metadata, rule and metadata errors). A file with no item
         /// yet (a new file) only starts its action record.
         /// </summary>
@@ -42,7 +42,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// The step before a file's content is written (.10, .21, .22): as a list item's (.24's BeginListItemImport: the
+        /// The step before a file's content is written (.WriteFile, .ImportFile, .ImportFolderItem): as a list item's (.FolderImport's BeginListItemImport: the
         /// existing one is replaced under the overwrite option). A file with no item yet has nothing to replace.
         /// </summary>
         private bool BeginFileImport(SPFile file, double innerProcessIndex)
@@ -52,7 +52,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// Copies the source web's quick launch onto the destination web (.2, .44; after its lists exist, so the links
+        /// Copies the source web's quick launch onto the destination web (.ExportWeb, .ExportProcess; after its lists exist, so the links
         /// find them): the nodes kept for the destination web (_quickLaunchNodes, by its URL or path), else the source
         /// web's, are added through the destination's client context where no node of that title stands yet, with their
         /// child nodes, in their order.
@@ -115,8 +115,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         }
 
         /// <summary>
-        /// Exports a web that stands as an area (.44: a source web whose skeleton has an ID): the area's web as .44's other
-        /// branch exports a web (rule check, then ExportWeb), then each of its sub-areas as .63's MigrateArea does.
+        /// Exports a web that stands as an area (.ExportProcess: a source web whose skeleton has an ID): the area's web as .ExportProcess's other
+        /// branch exports a web (rule check, then ExportWeb), then each of its sub-areas as .MigrateWeb's MigrateArea does.
         /// </summary>
         private void ExportArea(Area sourceArea, Area destinationArea, bool isWebCreated)
         {
@@ -136,8 +136,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
         }
         /// <summary>
-        /// A list folder that has a parent (.15, lists other than libraries) is exported as its folder item: the folder is
-        /// made at the destination by CreateFolder (.24), which hands back the destination folder and takes over the
+        /// A list folder that has a parent (.ExportFolder, lists other than libraries) is exported as its folder item: the folder is
+        /// made at the destination by CreateFolder (.FolderImport), which hands back the destination folder and takes over the
         /// folder's values. The parent path is where the source folder stands; CreateFolder reads it from the folder.
         /// </summary>
         private bool ExportFolderItem(SPFolder sourceFolder, SPFolder parentPath, SPFolder destinationFolder, bool doesRequireFolderCreation, double innerProcessIndex, out SPFolder destinationSPFolder)

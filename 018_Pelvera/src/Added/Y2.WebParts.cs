@@ -1,4 +1,4 @@
-// The web part retry of TaskRunnerCore.17 (the web parts queued in _webPartsToRetry are added again to their pages on
+// The web part retry of TaskRunnerCore.EnumerateList (the web parts queued in _webPartsToRetry are added again to their pages on
 // the destination web once both webs are known, and the ID the destination gives a list form web part is handed to the
 // other queued parts of that page). Missing from the first commit: 032's SPWebPart and SPWeb hold no such members. The
 // part is added through the destination web's web part pages service (032's WebPartPagesWebService, as 032's

@@ -1,6 +1,6 @@
 // The task's approval status option (035's Pelvera.XPlica.ContentApprovalStatusOptions, the type MetadataSettings
 // holds) read as the status option and status of the migrator's other model (018's Model.ContentApprovalStatusOptions,
-// XPlicaListManagement12.SPContentApprovalStatusType), as TaskRunnerCore.31 and .40 take it. Missing from the first
+// XPlicaListManagement12.SPContentApprovalStatusType), as TaskRunnerCore.UpdateItems and .PersistSystemData take it. Missing from the first
 // commit: those partials were written against a settings model whose option named the status itself.
 using XPlicaOption = Pelvera.XPlica.ContentApprovalStatusOptions;
 using StatusOption = Pelvera.XPlica.Exporting.Model.ContentApprovalStatusOptions;
@@ -10,7 +10,7 @@ namespace Pelvera.XPlica.Exporting
 {
     internal static class Y3ApprovalOptions
     {
-        /// <summary>The option as the status option of .40: not imported is None, from the source is the metadata
+        /// <summary>The option as the status option of .PersistSystemData: not imported is None, from the source is the metadata
         /// file's column, the others take the status SharePoint gives.</summary>
         public static StatusOption ToStatusOption(this XPlicaOption option)
         {
@@ -22,8 +22,8 @@ namespace Pelvera.XPlica.Exporting
             }
         }
 
-        /// <summary>The status an option sets by itself (.31's default arm): not imported leaves the item pending, as
-        /// .31's DoNotImport arm does; the other options name no fixed status, so the item keeps the one the library
+        /// <summary>The status an option sets by itself (.UpdateItems's default arm): not imported leaves the item pending, as
+        /// .UpdateItems's DoNotImport arm does; the other options name no fixed status, so the item keeps the one the library
         /// gives it (NoStatus).</summary>
         public static SPContentApprovalStatusType ToApprovalStatus(this XPlicaOption option)
         {

@@ -1,11 +1,11 @@
-// 032's field and RemoteObjectModel's list field under the names TaskRunnerCore.34 and .39 read them by. Missing from
+// 032's field and RemoteObjectModel's list field under the names TaskRunnerCore.SpecificValues and .PersistMetadata read them by. Missing from
 // the first commit.
 using Pelvera.SharePoint.Remoting;
 using ListField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339;
 
 namespace Pelvera.XPlica.Exporting
 {
-    /// <summary>A field's type as .34 reads it (Id, Name).</summary>
+    /// <summary>A field's type as .SpecificValues reads it (Id, Name).</summary>
     internal sealed class FieldTypeDescriptor
     {
         public FieldTypeDescriptor(int id, string name)
@@ -23,13 +23,13 @@ namespace Pelvera.XPlica.Exporting
         extension(SPField spField)
         {
             /// <summary>The column an unresolved taxonomy field is mapped to: its internal name, the key of the file's
-            /// ObjectNames (.39).</summary>
+            /// ObjectNames (.PersistMetadata).</summary>
             public string ColumnMapping => spField.InternalName;
         }
 
         extension(ListField listField)
         {
-            /// <summary>The field's type. No file of any version says which numeric type id a field carries (.34
+            /// <summary>The field's type. No file of any version says which numeric type id a field carries (.SpecificValues
             /// compares it with 544 before rebuilding a business data value), so the id is 0: not known, and that
             /// repair is not run; the name is the field's type name.</summary>
             public FieldTypeDescriptor TypeDescriptor => new FieldTypeDescriptor(0, listField.Type);

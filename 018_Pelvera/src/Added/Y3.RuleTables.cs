@@ -1,12 +1,12 @@
-// Two steps of the migration rules that TaskRunnerCore.54's PrepareExport calls and no file of any version holds
+// Two steps of the migration rules that TaskRunnerCore.PrepareExport's PrepareExport calls and no file of any version holds
 // (missing from the first commit):
 // - PrepareCustomMetadataRuleTableStructure: gives the rule table (_metadataRuleTable, built at the task's start by
 //   TaskRunnerCore15's PrepareMetadataRuleTableStructure) a column for each custom column of the source list, named as
-//   .59's CopyCustomColumnsIntoMetadataRuleRow fills them (internal name + "_XPlicaValue"; the transfer column is never
-//   copied), typed as .59 writes them (numbers and currency double, dates DateTime, the rest text).
-// - PrepareFolderInternalRuleForUserDefinedColumn: the folder counterpart of .57's
+//   .MetadataRuleRows's CopyCustomColumnsIntoMetadataRuleRow fills them (internal name + "_XPlicaValue"; the transfer column is never
+//   copied), typed as .MetadataRuleRows writes them (numbers and currency double, dates DateTime, the rest text).
+// - PrepareFolderInternalRuleForUserDefinedColumn: the folder counterpart of .UserColumnRules's
 //   PrepareItemInternalRuleForUserDefinedColumn. A folder rule has the same grammar as an item rule, so the item form
-//   builds it; its result is the folder condition (_folderConditionQuery, which .58 reads) and the item condition is left
+//   builds it; its result is the folder condition (_folderConditionQuery, which .IncrementalRules reads) and the item condition is left
 //   as it was.
 #if MAIN_TASKRUNNERCORE
 using System;

@@ -1,15 +1,15 @@
-// The web's groups as TaskRunnerCore.52 (ProcessWorkflowData: a 2010 three-state, approval or collect workflow's
+// The web's groups as TaskRunnerCore.TemplatesAndNavigation (ProcessWorkflowData: a 2010 three-state, approval or collect workflow's
 // assignee groups, rewritten from the source web's group to the target web's group of the same name) reads them:
 // SPWeb.GetGroup().GetUserGroupBySysID(Guid) / .GetGroupUserGroupListDetails(name), SPGroup (GroupUser)
-// .GetGroupName() / .GetGroupID(). Missing from the first commit. .52 was written for another version's group model,
+// .GetGroupName() / .GetGroupID(). Missing from the first commit. .TemplatesAndNavigation was written for another version's group model,
 // whose groups carry Guid ids; 032's SPGroup carries SharePoint's int id, so a group is not known by a Guid here: the
-// source lookup finds none, .52 then leaves the workflow's group id as it is (its "no target group" path).
+// source lookup finds none, .TemplatesAndNavigation then leaves the workflow's group id as it is (its "no target group" path).
 using System;
 using Pelvera.SharePoint.Remoting;
 
 namespace Pelvera.XPlica.Exporting
 {
-    /// <summary>A web's groups, looked up as .52 looks them up.</summary>
+    /// <summary>A web's groups, looked up as .TemplatesAndNavigation looks them up.</summary>
     internal sealed class WebGroupDirectory
     {
         private readonly SPWeb _web;

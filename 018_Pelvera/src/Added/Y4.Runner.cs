@@ -1,12 +1,12 @@
 // Steps of the main TaskRunnerCore partials that no file of the first commit holds (missing from the first commit):
-// - SPWeb.ExportWeb (.45): loads what the batch inventory counts next (the web's sub webs and lists, fresh).
-// - UpdateExportLibraryPairSettings (.54, .55): records the source/destination library pair in the run's library
-//   settings (TaskRunnerCore.64's LibrarySettings tables, saved by SerializeLibrarySettings). Its body is carried over
-//   from .64's PersistLibraryPair/AddLibrary (another version's form over its SharePointList and insertedListItems)
-//   onto this version's lists (IXPlicaList) and list cache (ListDetailsCache.4, which keeps the same column tables).
-// - ExportFile (.55: a single document of a library): the file counterpart of .4's ExportListItem. The item's file
-//   versions chosen by the task's version options (CanExportFile, as .4 chooses them), then the current file, are
-//   written through WriteFile (.10), which tracks each one itself.
+// - SPWeb.ExportWeb (.InventoryProcess): loads what the batch inventory counts next (the web's sub webs and lists, fresh).
+// - UpdateExportLibraryPairSettings (.PrepareExport, .RunTask): records the source/destination library pair in the run's library
+//   settings (TaskRunnerCore.LibrarySettingsAndLogs's LibrarySettings tables, saved by SerializeLibrarySettings). Its body is carried over
+//   from .LibrarySettingsAndLogs's PersistLibraryPair/AddLibrary (another version's form over its SharePointList and insertedListItems)
+//   onto this version's lists (IXPlicaList) and list cache (ListDetailsCache.DestinationFields, which keeps the same column tables).
+// - ExportFile (.RunTask: a single document of a library): the file counterpart of .ExportListItem's ExportListItem. The item's file
+//   versions chosen by the task's version options (CanExportFile, as .ExportListItem chooses them), then the current file, are
+//   written through WriteFile (.WriteFile), which tracks each one itself.
 using System;
 using System.Collections.Generic;
 using System.Data;

@@ -2960,7 +2960,7 @@ Namespace ExportWizard
         Public Shared Function [GetPropertyText]() As String
             Return NameOf([GetPropertyText])
         End Function
-        ' The agent settings file (HttpProxySettings) that 018's runner reads back (TaskRunnerCore.43.cs): one name.
+        ' The agent settings file (HttpProxySettings) that 018's runner reads back (TaskRunnerCore.BeginExportProcess.cs): one name.
         Public Shared Function [GetProxySettingsFileName]() As String
             Return Pelvera.XPlica.Exporting.ProcessManagement.XPlicaProductInformation.HttpFile
         End Function

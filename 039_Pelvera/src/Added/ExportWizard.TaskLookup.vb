@@ -3,7 +3,7 @@
 ' namespace Pelvera.XPlica.Model would hide the Model namespace that Pelvera.XPlica.UIManagement's files name), this
 ' one keeps them in the task's column mapping
 ' template (the engine reads MappingSettings.CreateInstance(Lookup.ColumnMappingTemplate).MetadataSettings, 018
-' ListDetailsCache/TaskRunnerCore.43). A TaskLookup is the task's lookup (LookupDataFile) with its template: each date
+' ListDetailsCache/TaskRunnerCore.BeginExportProcess). A TaskLookup is the task's lookup (LookupDataFile) with its template: each date
 ' member hands on to the template's MetadataSettings, and a change is saved into the template at once.
 Namespace ExportWizard
 

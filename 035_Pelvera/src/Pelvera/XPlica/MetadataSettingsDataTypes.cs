@@ -21,12 +21,12 @@ namespace Pelvera.XPlica
         /// </summary>
         FileSystemEncodingRules,
         /// <summary>
-        /// The name is read from a column of the metadata file (018's runner, TaskRunnerCore.23).</summary>
+        /// The name is read from a column of the metadata file (018's runner, TaskRunnerCore.CreateSiteAndFolders).</summary>
         TakeFromColumn,
-        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        // 018's ListDetailsCache.SpecialFields (another version's name): the mapped column.
         Use = TakeFromColumn,
         /// <summary>
-        /// The name given in the task (018's runner, TaskRunnerCore.23).</summary>
+        /// The name given in the task (018's runner, TaskRunnerCore.CreateSiteAndFolders).</summary>
         SetManually,
         // The names that 039's task summary viewer uses (a settings vocabulary of another version): where a name has a
         // meaning here it is an alias, else it is a value of its own that no setting of this model takes.
@@ -77,7 +77,7 @@ namespace Pelvera.XPlica
         /// Content type metadata will be mapped to a content type column in SharePoint.
         /// </summary>
         SharePointColumn,
-        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        // 018's ListDetailsCache.SpecialFields (another version's name): the mapped column.
         RetainExistingMapping = SharePointColumn,
         /// <summary>
         /// Content type is taken from a column of the external metadata source (ListDetailsCache in 018).
@@ -149,7 +149,7 @@ namespace Pelvera.XPlica
         /// </summary>
         SharePointColumn,
         /// <summary>
-        /// Approver comments are not imported (018's runner, TaskRunnerCore.15 and .38).</summary>
+        /// Approver comments are not imported (018's runner, TaskRunnerCore.ExportFolder and .ContentTypeAndComments).</summary>
         DoNotImport,
         // The names that 039's mapping templates window (ActivityLogExport.MappingSettingsForm) uses (another version's
         // vocabulary): an alias where the name has a meaning here, else a value of its own that no setting of this model takes.
@@ -170,7 +170,7 @@ namespace Pelvera.XPlica
         /// SharePoint dates will be updated with the corresponding dates.
         /// </summary>
         SharePointColumn,
-        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        // 018's ListDetailsCache.SpecialFields (another version's name): the mapped column.
         Use = SharePointColumn,
         /// <summary>
         /// File System dates will be updated with the corresponding dates.
@@ -185,7 +185,7 @@ namespace Pelvera.XPlica
         /// </summary>
         ExternalColumn,
         /// <summary>
-        /// A date given in the task (018's runner, TaskRunnerCore.35 and .36).</summary>
+        /// A date given in the task (018's runner, TaskRunnerCore.SystemDates and .SystemDatesAndUsers).</summary>
         Specified,
         // The names that 039's task wizard pages use.
         None = NotApplicable,
@@ -242,7 +242,7 @@ namespace Pelvera.XPlica
         /// SharePoint users will be updated
         /// </summary>
         SharePointColumn,
-        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        // 018's ListDetailsCache.SpecialFields (another version's name): the mapped column.
         Use = SharePointColumn,
         /// <summary>
         /// File System users will be updated
@@ -257,7 +257,7 @@ namespace Pelvera.XPlica
         /// </summary>
         ExternalColumn,
         /// <summary>
-        /// A user given in the task (018's runner, TaskRunnerCore.36 and .37).</summary>
+        /// A user given in the task (018's runner, TaskRunnerCore.SystemDatesAndUsers and .SystemUserMapping).</summary>
         Specified,
         // The names that 039's task wizard pages use.
         None = NotApplicable,
@@ -320,7 +320,7 @@ namespace Pelvera.XPlica
         /// Approval status metadata will not be imported.
         /// </summary>
         DoNotImport,
-        // 018's TaskRunnerCore.41 (another version's name): not applicable = not imported.
+        // 018's TaskRunnerCore.UpdateSystemData (another version's name): not applicable = not imported.
         NA = DoNotImport,
         /// <summary>
         /// Approval status metadata will be mapped to an existing SharePoint moderation
@@ -351,7 +351,7 @@ namespace Pelvera.XPlica
         /// Common Check In Comments will be applied on imported items.
         /// </summary>
         FromSource,
-        // 018's ListDetailsCache.7 (another version's name): the mapped column.
+        // 018's ListDetailsCache.SpecialFields (another version's name): the mapped column.
         RetainExistingMapping = FromSource,
         /// <summary>
         /// Common Check In Comments will not applied on imported items

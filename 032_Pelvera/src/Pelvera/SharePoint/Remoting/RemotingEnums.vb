@@ -394,11 +394,11 @@ Namespace Pelvera.SharePoint.Remoting
         ' this model connects to reports them, so the metadata-update pass (Update) checks the file out instead.
         CheckOutEnabledLibrary = 6
         Unversioned = 7
-        ' The names 018's runners (TaskRunnerCore.26, .39, .40, .44) and CAMLSettings compare a family with: the 2010 family by
+        ' The names 018's runners (TaskRunnerCore.MigratePermissions, .PersistMetadata, .PersistSystemData, .ExportProcess) and CAMLSettings compare a family with: the 2010 family by
         ' its version number and as the 64-bit servers the server-service client (the runner's x64 updater) runs on, 2007 as
         ' the 32-bit ones; 2016, which no server this model connects to reports; and a file system source (no server at all).
         SPVersionFamily14 = SharePoint2010
-        ' ... and MetadataImporter.7 (018's list permission step): the first family the client object model reads, and 2007.
+        ' ... and MetadataImporter.ListPermissions (018's list permission step): the first family the client object model reads, and 2007.
         SP2010CSOM = SharePoint2010
         MOSS = SharePoint2007
         X64 = SharePoint2010

@@ -1,4 +1,4 @@
-' The content type's web, as the migrator engine (part 018, TaskRunnerCore.45) logs each content type it checks:
+' The content type's web, as the migrator engine (part 018, TaskRunnerCore.InventoryProcess) logs each content type it checks:
 ' the ids of its web and site collection and whether it is a site content type. Missing from the first commit; it
 ' reads the web the content type was read from (objParent), which only this class holds.
 Namespace Pelvera.SharePoint.Remoting

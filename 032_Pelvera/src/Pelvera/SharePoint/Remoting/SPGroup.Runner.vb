@@ -1,4 +1,4 @@
-' A group of a web as part 018's group migration (TaskRunnerCore.26/.27) finds it by name (missing from the first
+' A group of a web as part 018's group migration (TaskRunnerCore.MigratePermissions/.UserGroups) finds it by name (missing from the first
 ' commit): the migrator reads the web's groups through their model (SPUserGroup) and hands them on as SPGroup.
 Namespace Pelvera.SharePoint.Remoting
     Partial Public Class SPGroup

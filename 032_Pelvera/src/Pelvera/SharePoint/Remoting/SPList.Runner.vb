@@ -1,4 +1,4 @@
-' The list's content approval as the migrator engine (part 018: TaskRunnerCore.17 and .18) switches it for the
+' The list's content approval as the migrator engine (part 018: TaskRunnerCore.EnumerateList and .ProcessList) switches it for the
 ' length of an export. Missing from the first commit; like AllowMultiResponses and ShowUser, the change is queued
 ' in the list's pending updates (which only this class holds) and sent by Update.
 Namespace Pelvera.SharePoint.Remoting

@@ -1,4 +1,4 @@
-' What part 018's group migration (TaskRunnerCore.26/.27) needs of a web that is not in the first commit: dropping
+' What part 018's group migration (TaskRunnerCore.MigratePermissions/.UserGroups) needs of a web that is not in the first commit: dropping
 ' the web's cached site groups and users, so that groups it has just created, changed or removed are read again.
 Namespace Pelvera.SharePoint.Remoting
     Partial Public Class SPWeb

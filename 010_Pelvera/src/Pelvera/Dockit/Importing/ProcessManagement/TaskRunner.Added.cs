@@ -152,7 +152,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         private const string NotSatisfied = nameof(NotSatisfied);
         #endregion
 
-        #region Nested types (as in the migrator's runner of the same family, 018 TaskRunnerCore.62)
+        #region Nested types (as in the migrator's runner of the same family, 018 TaskRunnerCore.NestedTypes)
         /// <summary>
         /// Outcome of checking one metadata rule; ErrorOccurred is kept apart from NotSatisfied so a failed check is
         /// not read as a rule that simply did not match.
@@ -417,7 +417,7 @@ namespace Pelvera.Dockit.Importing.ProcessManagement
         }
         #endregion
 
-        #region System data of an item (carried over from 018 TaskRunnerCore.40 PersistSystemData, over the item's default fields)
+        #region System data of an item (carried over from 018 TaskRunnerCore.PersistSystemData PersistSystemData, over the item's default fields)
         /// <summary>
         /// Writes the item's system dates, users and approval status, as the mapping asks, through the server service
         /// (_x64updater): the values are the item's default fields (DefaultItemFields), dates in universal time where

@@ -20,7 +20,7 @@ namespace Pelvera.XPlica.Exporting.Model
         {
             DontOverwrite,
             Overwrite,
-            // Existing views keep their settings and take the source's values in addition (018's runner .25).
+            // Existing views keep their settings and take the source's values in addition (018's runner .ListViews).
             AppendSourceValuesToTheExistingValues,
             // The names that 039's task wizard pages use (Askme: the choice is left to the run).
             Ignore = DontOverwrite,

@@ -94,7 +94,7 @@ namespace Pelvera.XPlica.Exporting.Model
             Site = 0,
             List = 1,
             Both = 2,
-            // No workflow type chosen (018's runners .13 and .15 test for it).
+            // No workflow type chosen (018's runners .FolderItemsAndAttachments and .ExportFolder test for it).
             None = 3,
             // The names that 039's task wizard pages use.
             SiteOnly = Site,

@@ -68,7 +68,7 @@ namespace Pelvera.XPlica.Exporting.Model
             doNotUpdateIfAvailable = Ignore,
             updateIfAvailable = Update,
             OverWriteIfAvailable = Overwrite,
-            // MetadataImporter.7's role step: keep the destination role and add the source role's rights to it.
+            // MetadataImporter.ListPermissions's role step: keep the destination role and add the source role's rights to it.
             DontOverwrite = Update,
             // The names that 039's task wizard pages use.
             AlwasyUpdate = Update,
@@ -83,7 +83,7 @@ namespace Pelvera.XPlica.Exporting.Model
             Inherit = 1,
             BreakInheritance = 2,
             maintainInheritance = MaintainAsInSource,
-            // The name MetadataImporter.7 (the list permission step) uses.
+            // The name MetadataImporter.ListPermissions (the list permission step) uses.
             AsInSource = MaintainAsInSource,
             assignPermissionsOnTarget = Inherit
         }

@@ -10,7 +10,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         ChangedOnToday,
         LastOneWeek,
         LastTwoWeek,
-        // .4.2's name of the current week (IdentifyDateRange).
+        // .RuleChecks's name of the current week (IdentifyDateRange).
         ChangedThisWeek = WithinThisWeek
     }
 }

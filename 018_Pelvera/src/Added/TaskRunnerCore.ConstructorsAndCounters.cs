@@ -19,7 +19,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             InitializeListItemProcessCountSet();
         }
 
-        // TaskRunnerCore.42 holds these two constructors in the main version; when it is built (MAIN_TASKRUNNERCORE), these stay out.
+        // TaskRunnerCore.Initialization holds these two constructors in the main version; when it is built (MAIN_TASKRUNNERCORE), these stay out.
 #if !MAIN_TASKRUNNERCORE
         public TaskRunnerCore(string serverUrl, string token, bool useDefaultCredentials, bool encrypt, bool compress,
             ICredentials sourceCredentials, ICredentials destinationCredentials, SPAuthenticationMode spSourceAuthenticationMode,

@@ -48,7 +48,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
 		#endregion
 		
-		// The main version's copies of these members are TaskRunnerCore.60's (over its own log writers and fields); when .60 is
+		// The main version's copies of these members are TaskRunnerCore.ActivityTracking's (over its own log writers and fields); when .ActivityTracking is
 		// built (MAIN_TASKRUNNERCORE defined in the project), these stay out.
 #if !MAIN_TASKRUNNERCORE
 		#region [ Internal Method ]

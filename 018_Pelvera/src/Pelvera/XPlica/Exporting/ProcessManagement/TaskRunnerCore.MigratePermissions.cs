@@ -124,7 +124,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
             return isViewDeleted;
         }
-        // IsRomWSAccessible: TaskRunnerCore.56 holds the fuller copy (the destination server-service client's answer),
+        // IsRomWSAccessible: TaskRunnerCore.ListsAndMetadataFiles holds the fuller copy (the destination server-service client's answer),
         // which MigratePermissions below reads.
 
         /// <summary>

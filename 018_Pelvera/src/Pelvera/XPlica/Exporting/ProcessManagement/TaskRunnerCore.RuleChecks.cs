@@ -447,7 +447,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
         // This version's runner itself (its constructor, the TaskRunnerBase overrides PerformExecute/OnBeforeExecute/OnExecute/
         // PerformRunner that the main version's base does not declare, and the steps they run over its own object wrappers, batch
-        // and lookup files): the main version's run is TaskRunnerCore.55's RunTask; when the main set is built
+        // and lookup files): the main version's run is TaskRunnerCore.RunTask's RunTask; when the main set is built
         // (MAIN_TASKRUNNERCORE), this stays out.
 #if !MAIN_TASKRUNNERCORE
         #region "TaskRunnerCore Constructor"

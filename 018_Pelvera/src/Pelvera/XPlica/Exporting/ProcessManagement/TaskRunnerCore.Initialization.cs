@@ -46,7 +46,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
     public partial class TaskRunnerCore : TaskRunnerBase, ITaskRunner
     {
         /// <summary>
-        /// The groups created with another owner than the default one, with that owner (.27 adds them, .26 and .29 set
+        /// The groups created with another owner than the default one, with that owner (.UserGroups adds them, .MigratePermissions and .ListPermissionsCsom set
         /// the owners once the users are migrated), kept for the life of this runner.
         /// </summary>
         private Dictionary<Pelvera.SharePoint.Remoting.SPGroup, string> _groupIds = new Dictionary<Pelvera.SharePoint.Remoting.SPGroup, string>();

@@ -71,7 +71,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             Calculation,
             Migration,
             Updating,
-            // No stage: the row's status index .2 sets after a page check-in (as .44 sets -1 for an unavailable item).
+            // No stage: the row's status index .ExportWeb sets after a page check-in (as .ExportProcess sets -1 for an unavailable item).
             Undefined = -1
         }
 
@@ -107,7 +107,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             CouldntContinue,
             CompleteWithNonfatalErrors,
             TaskNotStarted,
-            // The export climbed to the root object of the source (.44 reports it as complete).
+            // The export climbed to the root object of the source (.ExportProcess reports it as complete).
             RootObjectReached
         }
 
