@@ -21,7 +21,7 @@ namespace a
     using Pelvera.XPlica.Exporting.Model.RMA;
     using Pelvera.XPlica.ScriptEditor;
 
-    public partial class j8osm : b, __neb8e40d572004dcfc5f37f2a.C0mct
+    public partial class TaskRunnerCore : b, __neb8e40d572004dcfc5f37f2a.C0mct
     {
         /// <summary>
         /// Decides whether a list item is copied. In lists other than document libraries with
@@ -354,7 +354,7 @@ namespace a
 
                 sp();
 
-                if (oj(sourceWeb, targetWeb, ref text1, ref text2, ref text3, ref text4) == j8osm.ProcessState.Break)
+                if (oj(sourceWeb, targetWeb, ref text1, ref text2, ref text3, ref text4) == TaskRunnerCore.ProcessState.Break)
                     return;
 
                 // SharePoint 2003 sites with an associated area are walked through their areas,
@@ -454,7 +454,7 @@ namespace a
         {
             try
             {
-                if (oj(sourceArea.AssociatedWeb, targetArea.AssociatedWeb, ref text1, ref text2, ref text3, ref text4) == j8osm.ProcessState.Break)
+                if (oj(sourceArea.AssociatedWeb, targetArea.AssociatedWeb, ref text1, ref text2, ref text3, ref text4) == TaskRunnerCore.ProcessState.Break)
                     return;
 
                 if (jm.SiteOptions.ImportAllSitesAndSites)

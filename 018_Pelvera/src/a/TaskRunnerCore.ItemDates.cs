@@ -2,7 +2,7 @@ using System;
 
 namespace a
 {
-    public class j8osm : b, __neb8e40d572004dcfc5f37f2a.C0mct
+    public class TaskRunnerCore : b, __neb8e40d572004dcfc5f37f2a.C0mct
     {
 
         #region Export Folder methods
