@@ -1,4 +1,4 @@
-// The approval states a source's status table maps its status texts to (TaskRunnerCore_CoUpU's SetContentApprovalStatus
+// The approval states a source's status table maps its status texts to (TaskRunnerCore.ContentTypeAndApproval's SetContentApprovalStatus
 // turns each into the destination's SPContentApprovalStatusType). Missing from the first commit; the values are
 // SharePoint's moderation status numbers, in the order of SPContentApprovalStatusType's states.
 namespace Pelvera.DMS

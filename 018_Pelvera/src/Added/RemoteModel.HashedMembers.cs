@@ -1,6 +1,6 @@
 // The run's list, field, content type, folder, file, item and web (RemoteObjectModel's list and field classes over
 // 032's SPList/SPField; 032's SPContentType, SPFolder, SPFile, SPListItem, SPWeb, SPVersion) under the hashed names the
-// content-type update partial (TaskRunnerCore_CoUpU) reads them by: missing from the first commit. Each is named for
+// content-type update partial (TaskRunnerCore.ContentTypeAndApproval) reads them by: missing from the first commit. Each is named for
 // what its callers do with it and hands on to the 032 member that does it (RemoteObjectModel already gives the same
 // hashed names to its field's names, e.g. d6vDpZ, and to the list's URL, __na125081a0ea7a5c88b26f709). Also the field's
 // key, log name and destination type as TaskRunnerCore.Export and .MetadataRuleRows read them, and its value forms for .CreateSiteAndFolders and .SpecificValues.
@@ -15,7 +15,7 @@ namespace Pelvera.XPlica.Exporting
     {
         extension(SPContentType contentType)
         {
-            /// <summary>The content type's id (CoUpU tests its prefix and writes it to the item's content type id column).</summary>
+            /// <summary>The content type's id (.ContentTypeAndApproval tests its prefix and writes it to the item's content type id column).</summary>
             public string xRXJGZ => contentType.ID;
             /// <summary>The content type's name (written to the item's content type column, listed for association).</summary>
             public string __ne4a280d20f0fb19bff4121a7 => contentType.Name;
@@ -97,7 +97,7 @@ namespace Pelvera.XPlica.Exporting
         public static string __n0dbb4f2970696647f5a04bd4(this SPFile file, string internalName, string value) => file.SetMetadataValue(internalName, value);
         public static string __n0dbb4f2970696647f5a04bd4(this SPListItem item, string internalName, string value) => item.SetMetadataValue(internalName, value);
 
-        // The web's server version, and its family (CoUpU compares it as a number: above 1 is 2010 or later).
+        // The web's server version, and its family (.ContentTypeAndApproval compares it as a number: above 1 is 2010 or later).
         public static SPVersion __nb51a80b70327edd44be69cbd(this SPWeb web) => web.Version;
         public static SPVersionFamily __n1c94c7bc37d47bde89cffede(this SPVersion version) => version.Family;
     }

@@ -10,7 +10,7 @@ using Pelvera.SharePoint.Remoting;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
-    internal static class Y2ModelMembers
+    internal static class FolderListColumnMembers
     {
         extension(SPFolder folder)
         {

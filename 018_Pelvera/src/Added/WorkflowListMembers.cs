@@ -7,7 +7,7 @@ using Pelvera.SharePoint.Remoting;
 
 namespace Pelvera.XPlica.Exporting
 {
-    internal static class Y3WorkflowLists
+    internal static class WorkflowListMembers
     {
         public static string ExportListXml(this SPList list) => list?.AbsoluteUrl ?? string.Empty;
     }

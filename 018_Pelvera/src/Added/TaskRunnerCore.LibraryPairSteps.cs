@@ -17,7 +17,7 @@ using IContentTypeField = __n9571a7e38acef1757c493517.__nd840af5e531319a76129f33
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
-    internal static class Y4WebMembers
+    internal static class WebExportMembers
     {
         /// <summary>
         /// Loads the web's sub webs and lists anew, as the inventory then counts them (GetWebsCount, GetListsCount,

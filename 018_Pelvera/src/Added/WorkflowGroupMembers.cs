@@ -26,7 +26,7 @@ namespace Pelvera.XPlica.Exporting
         public SPGroup GetGroupUserGroupListDetails(string groupName) => string.IsNullOrEmpty(groupName) ? null : _web.FindUserGroupByName(groupName, false);
     }
 
-    internal static class Y3WorkflowGroups
+    internal static class WorkflowGroupMembers
     {
         public static WebGroupDirectory GetGroup(this SPWeb web) => new WebGroupDirectory(web);
 

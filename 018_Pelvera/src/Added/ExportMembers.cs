@@ -31,7 +31,7 @@ namespace Pelvera.XPlica.Exporting
         }
     }
 
-    internal static class Y3ExportMembers
+    internal static class ExportMembers
     {
         private static readonly SourceUrlResolver Resolver = new SourceUrlResolver();
 

@@ -9,7 +9,7 @@ using Pelvera.SharePoint.Remoting.ServiceManagement;
 
 namespace Pelvera.XPlica.Exporting
 {
-    internal static class Y2ListMembers
+    internal static class ListSettingsMembers
     {
         /// <summary>How the list's user values are resolved (.ImportFolderItem sets it on a routed destination list, as .EnumerateList/.ProcessList do with
         /// SetNTNameQueryType).</summary>

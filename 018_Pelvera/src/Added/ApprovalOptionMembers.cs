@@ -8,7 +8,7 @@ using Pelvera.XPlica.Exporting.XPlicaListManagement12;
 
 namespace Pelvera.XPlica.Exporting
 {
-    internal static class Y3ApprovalOptions
+    internal static class ApprovalOptionMembers
     {
         /// <summary>The option as the status option of .PersistSystemData: not imported is None, from the source is the metadata
         /// file's column, the others take the status SharePoint gives.</summary>

@@ -11,7 +11,7 @@ using Pelvera.SharePoint.Remoting.WebPartPagesManagement;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
-    internal static class Y2WebParts
+    internal static class WebPartRetryMembers
     {
         // The ID the destination assigned, recorded for a queued part of the same page (SetID).
         private static readonly ConditionalWeakTable<SPWebPart, string> _assignedIds = new ConditionalWeakTable<SPWebPart, string>();

@@ -1,7 +1,7 @@
 // Members the main version's TaskRunnerCore partials read and no file of the first commit holds (missing from the first
 // commit): SPServerVersion with SPVersion.GetServerVersion() (.ImportFile compares the destination server with SharePoint 2010
 // and 2013 before it updates system metadata); the runner's ActionResult property, which WebDetailsCache sets (.ExportControllers's
-// result constants are TaskRunnerCore.ActionResults, Names.cs); GetApprovalText (.ImportFolderItem, .UpdateItems: the inverse of _CoUpU's
+// result constants are TaskRunnerCore.ActionResults, Names.cs); GetApprovalText (.ImportFolderItem, .UpdateItems: the inverse of .ContentTypeAndApproval's
 // SetContentApprovalStatus); the main version's CanAllowToImport (.ImportFile, .ImportFolderItem, .ListViews, .UpdateItems; the non-partial copy
 // Pelvera.XPlica.Exporting.ProcessManagement.TaskRunnerCore.cs holds another version's); GetMetadataRowForFile (.CreateSiteAndFolders,
 // .UpdateItems: the file form of .ImportFolderItem's GetMetadataRowForFolder); BeginDocumentVersioning (.ImportFile, .ImportFolderItem: the check-out that

@@ -18,7 +18,7 @@ namespace Pelvera.XPlica.Exporting
         public string Name { get; }
     }
 
-    internal static class Y3FieldMembers
+    internal static class FieldNameMembers
     {
         extension(SPField spField)
         {

@@ -12,7 +12,7 @@ using Pelvera.XPlica.Exporting.Model;
 
 namespace Pelvera.XPlica.Exporting.ProcessManagement
 {
-    internal static class Y1ModelMembers
+    internal static class RunnerModelMembers
     {
         extension(SPWeb web)
         {
