@@ -282,7 +282,7 @@ namespace Migrator.Tests
                 " " + XPlicaList.UpToVersion10Files_DMM + "='' " + XPlicaList.SourceNumberOfVersions + "='1.0'/>";
         }
 
-        // A run writes its migrated-items file (TaskRunnerCore15) over the one of an earlier run: when its table holds
+        // A run writes its migrated-items file (TaskRunnerCore.ImportedItemsAndRuleTables) over the one of an earlier run: when its table holds
         // fewer items than that file (lines the reload could not read are skipped), nothing of the longer file stays.
         [Fact]
         public void RunWritesItsMigratedItemsFileWhole()

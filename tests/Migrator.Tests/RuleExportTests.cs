@@ -21,7 +21,7 @@ namespace Migrator.Tests
 {
     // The migration rule checks of a list and its folders (TaskRunnerCore.RuleChecks's PrepareListExport and PrepareFolderExport,
     // as .ExportFolder calls them before it exports a folder), on a library of the SharePoint stand-in, with the rule table the run
-    // builds (TaskRunnerCore15's PrepareMetadataRuleTableStructure).
+    // builds (TaskRunnerCore.ImportedItemsAndRuleTables's PrepareMetadataRuleTableStructure).
     public class RuleExportTests : IDisposable
     {
         private const BindingFlags Flags = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;

@@ -1,4 +1,4 @@
-// The common type of the four rule settings (web, list, folder, item) under which TaskRunnerCore15 holds them.
+// The common type of the four rule settings (web, list, folder, item) under which TaskRunnerCore.ImportedItemsAndRuleTables holds them.
 namespace Pelvera.XPlica.Exporting.Model
 {
     public abstract class MigrationRuleSettings

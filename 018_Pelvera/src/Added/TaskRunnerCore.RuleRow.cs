@@ -2,9 +2,9 @@
 // PrepareListItemExport, ValidateMetadataRules), which the main version's partials call (.DestinationAssociation, .ExportFolder, .ExportProcess, .InventoryProcess), joined to the
 // main version's rule table. Missing from the first commit, written from .RuleChecks's calls:
 // - its names for the main set's values: the task (_TaskDefinition = _taskSettings), the rule table and its row
-//   (CurrentRowTable = TaskRunnerCore15's _metadataRuleTable, currentRowTableSource = .MetadataRuleRows's _metadataRuleRow), the list
-//   condition (listRuleExpression = TaskRunnerCore15's _migrationConditionQuery), and the folder and item conditions, which
-//   TaskRunnerCore15's PrepareMetadataRuleTableStructure builds through PrepareFolder/ItemMigrationQueryString;
+//   (CurrentRowTable = TaskRunnerCore.ImportedItemsAndRuleTables's _metadataRuleTable, currentRowTableSource = .MetadataRuleRows's _metadataRuleRow), the list
+//   condition (listRuleExpression = TaskRunnerCore.ImportedItemsAndRuleTables's _migrationConditionQuery), and the folder and item conditions, which
+//   TaskRunnerCore.ImportedItemsAndRuleTables's PrepareMetadataRuleTableStructure builds through PrepareFolder/ItemMigrationQueryString;
 // - the object's values (init*BasicParameters) and the rule row's filling: SetMetaDataParameter hands the system values on
 //   to .MetadataRuleRows's CopyDefaultValueIntoMetadataRuleRow (the values the main rule table has no column for – users, time zone, the
 //   formatted dates, the count – are not written), FillRuleRow the folder's or file's own columns to .MetadataRuleRows's
@@ -242,7 +242,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             }
         }
 
-        /// <summary>The folder rules' condition, built as TaskRunnerCore15's PrepareListMigrationQueryString builds the list's.</summary>
+        /// <summary>The folder rules' condition, built as TaskRunnerCore.ImportedItemsAndRuleTables's PrepareListMigrationQueryString builds the list's.</summary>
         private void PrepareFolderMigrationQueryString(List<MigrationRules> rules)
         {
             folderRuleExpression = JoinMigrationRules(rules);

@@ -1,7 +1,7 @@
 // Two steps of the migration rules that TaskRunnerCore.PrepareExport's PrepareExport calls and no file of any version holds
 // (missing from the first commit):
 // - PrepareCustomMetadataRuleTableStructure: gives the rule table (_metadataRuleTable, built at the task's start by
-//   TaskRunnerCore15's PrepareMetadataRuleTableStructure) a column for each custom column of the source list, named as
+//   TaskRunnerCore.ImportedItemsAndRuleTables's PrepareMetadataRuleTableStructure) a column for each custom column of the source list, named as
 //   .MetadataRuleRows's CopyCustomColumnsIntoMetadataRuleRow fills them (internal name + "_XPlicaValue"; the transfer column is never
 //   copied), typed as .MetadataRuleRows writes them (numbers and currency double, dates DateTime, the rest text).
 // - PrepareFolderInternalRuleForUserDefinedColumn: the folder counterpart of .UserColumnRules's
