@@ -1,5 +1,5 @@
 ' The screen of a task's last validation run (missing from the first commit), written as a plain dialog from its one
-' caller, the results viewer's settings page link (TaskActivityViewer.4.vb, NAVIGATE_PREVALIDATE_VIEW): it shows the task,
+' caller, the results viewer's settings page link (TaskActivityViewer.GridLinksAndIcons.vb, NAVIGATE_PREVALIDATE_VIEW): it shows the task,
 ' the time of the run and the validation record that the runner leaves (TaskRunner's TaskValidation.xml: the task's
 ' activities, then each library's), read from ActivityLogPath.
 Imports System.IO

@@ -4,7 +4,7 @@ Namespace Pelvera.Dockit.UIManagement
 
     Partial Public Class TaskActivityViewer
 
-        ''' <summary>Serialize's save: the task result report (SaveTaskResult, TaskActivityViewer.2.vb).</summary>
+        ''' <summary>Serialize's save: the task result report (SaveTaskResult, TaskActivityViewer.SaveTaskResult.vb).</summary>
         Private Sub SaveResult(ByVal fileName As String)
             SaveTaskResult(fileName)
         End Sub
