@@ -9,7 +9,7 @@ namespace Pelvera.DMS
 	/// Folders and files where the task wizards and engines keep their tasks, histories, templates and
 	/// settings, and the scheduler that runs saved tasks. The data root is the common application data
 	/// folder (Pelvera\DocKIT), or the folder named by the PELVERA_DATA_ROOT environment variable. Not a static class:
-	/// 027's task settings page creates one (TaskSettingsPage.2.vb).
+	/// 027's task settings page creates one (TaskSettingsPage.ValidateAndLoad.vb).
 	/// </summary>
 	public partial class TaskManager
 	{
