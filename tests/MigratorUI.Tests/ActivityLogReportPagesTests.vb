@@ -20,7 +20,7 @@ Public Class ActivityLogReportPagesTests
 
     ' Job 4: the viewer shows the report's pages; the summary page gets its columns when it is selected, and its error
     ' button (on at first; the user turns errors off) fills it again from the run's activity log
-    ' (ActivityLogReport.8.vb RunPrimaryExport → .6.vb LoadActivityRows). The run's log is an Access file that Mono
+    ' (ActivityLogReport.ColumnsAndRows.vb RunPrimaryExport → .LoadActivityRows.vb LoadActivityRows). The run's log is an Access file that Mono
     ' can't open, so the fill writes its "no activity rows" row.
     <Fact>
     Public Sub SummaryPageErrorButtonFillsThePageFromTheRunsLog()

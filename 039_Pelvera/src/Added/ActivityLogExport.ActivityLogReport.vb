@@ -1,23 +1,23 @@
 ' What the activity-log report pages (ActivityLogExport.ActivityLogReport: the report pages of the task activity viewer
 ' MetadataViewer.TaskActivityForm) call and no file holds, written from the class's files:
-'  - ActivityLogReport.ReportBuilder: what a page's writer is to the page's fill (.2-.9: OnPrepare, OnBeginPage, AddRow
-'    with its message, OnEndPage, OnEnd, ProcessText, the row counts). .2.2's LibraryDataTable/CommonBatchLibraryDataTable
-'    declare it; the grid target (.2.2 ExportGridTarget) and the file writers of .10 (PageWriter, IPagedReportSink,
+'  - ActivityLogReport.ReportBuilder: what a page's writer is to the page's fill (.LoadAndSummary to .LinksAndGridHandlers: OnPrepare, OnBeginPage, AddRow
+'    with its message, OnEndPage, OnEnd, ProcessText, the row counts). .TableWriters' LibraryDataTable/CommonBatchLibraryDataTable
+'    declare it; the grid target (.TableWriters ExportGridTarget) and the file writers of .PageWriters (PageWriter, IPagedReportSink,
 '    ListPageWriter, PagedReportBuilder) hold the same members and declare no contract: their halves here join them (the
-'    grid target, the grid on screen, has nothing to prepare). PageWriter's other half (.2.2) declares it with its AddRow.
+'    grid target, the grid on screen, has nothing to prepare). PageWriter's other half (.TableWriters) declares it with its AddRow.
 '  - the report's pages and their grids and toolbar controls (as the constructor sets them; ToolbarPage is the toolbar
 '    grid page, App.vbproj alias), Pages = the base's page list, the task icon (CreateIcon), the left-button flag of the
-'    grid handlers (Grid_MouseDown), and the handlers the constructor wires under other names than .9's: Grid_KeyDown =
+'    grid handlers (Grid_MouseDown), and the handlers the constructor wires under other names than .LinksAndGridHandlers': Grid_KeyDown =
 '    FileGrid_KeyDown, Grid_MouseUp = Grid_MouseDown, TasksGrid_DoubleClick = FileGrid_DoubleClick, the sources/targets
 '    link clicks = PathGrid_DoubleClick/DetailGrid_DoubleClick, HelpBrowser_Navigating = BtnMigration_LinkClicked (the
 '    help page's report links; PageControl, the page whose window owns the dialogs they open, is that page).
-'  - the pages Load (.2) addresses under another version's names, joined to the constructor's pages by the fill each
+'  - the pages Load (.LoadAndSummary) addresses under another version's names, joined to the constructor's pages by the fill each
 '    gets: SummaryPageView = the summary page, ComparisonPageView = the targets page (library comparison),
 '    ReportPageView = the settings page (the run's process result and configurations), PopulatePageView and
 '    ActivityRowsPageView = the activity and summary pages (the fills their status buttons run), OptionsPageView = the
 '    history page, FillPageView/FillReportPageView = the overview page, AllActivityRowsPageView = the schedule page,
 '    ActivityLogPageView = the about page, DocumentPageView = the help page.
-'  - the controls .8's handlers read under another form's names, joined to the page controls the constructor wires each
+'  - the controls .ColumnsAndRows' handlers read under another form's names, joined to the page controls the constructor wires each
 '    handler to: pbViewerUserProfileProp = the activity page (RunSecondaryExport, its status buttons), pbHeaderFooter =
 '    the summary page (RunPrimaryExport), cbGrpUsrProp/cbFNGr = the activity page's group-by/view filters, chkSNo = its
 '    advanced view button, radCondition/grpConditions = its tip button/tip browser, cbGrpHdFt/cbFNGrHdFt = the summary
@@ -374,7 +374,7 @@ Namespace ActivityLogExport
             XPlicaAddRowToDataTable(table, values)
         End Sub
 
-        ''' <summary>Saves the page to the file the user chose: the report database at that path (.9).</summary>
+        ''' <summary>Saves the page to the file the user chose: the report database at that path (.LinksAndGridHandlers).</summary>
         Private Sub LoadHtmlFile(ByVal fileName As String)
             InsertRecordForMigrationDB(fileName)
         End Sub
@@ -468,7 +468,7 @@ Namespace ActivityLogExport
 
         Partial Private Class PageWriter
 
-            ''' <summary>The report and the page's table under the names of the writer's other half (.2.2, whose
+            ''' <summary>The report and the page's table under the names of the writer's other half (.TableWriters, whose
             ''' constructor repeated this one's and is dropped).</summary>
             Private ReadOnly Property _Form() As ActivityLogReport
                 Get

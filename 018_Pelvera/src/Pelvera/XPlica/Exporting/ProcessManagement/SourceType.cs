@@ -11,7 +11,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         SharePointSource = SharePoint,
         // The value of a column that comes from the metadata file (039 ActivityLogReport2.4.vb:240).
         Property = LookupFile,
-        // The column source that is not a file (039 ActivityLogReport.4.vb:207).
+        // The column source that is not a file (039 ActivityLogReport.BuildReport.vb:207).
         Database = SharePoint
     }
 }
