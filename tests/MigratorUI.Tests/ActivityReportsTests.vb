@@ -73,7 +73,7 @@ Public Class ActivityReportsTests
     End Sub
 
     ' Job 4, the report pages' toolbars: on the resolution tip page the tip button shows and hides the tip browser (the
-    ' handler the report wires to it, ActivityLogReport2.7.vb ToggleDetailPanel).
+    ' handler the report wires to it, ActivityLogReport2.ColumnsAndRows.vb ToggleDetailPanel).
     <Fact>
     Public Sub ResolutionTipButtonShowsAndHidesTheTipBrowser()
         Dim report As New ActivityLogExport.ActivityLogReport2("PublishLog", "Default")

@@ -9,7 +9,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         Field = SharePoint,
         List = SharePoint,
         SharePointSource = SharePoint,
-        // The value of a column that comes from the metadata file (039 ActivityLogReport2.4.vb:240).
+        // The value of a column that comes from the metadata file (039 ActivityLogReport2.ExportActivityLog.vb:240).
         Property = LookupFile,
         // The column source that is not a file (039 ActivityLogReport.BuildReport.vb:207).
         Database = SharePoint
