@@ -2,7 +2,7 @@
 ' halves (MappingSettingsForm.designer.vb, .2-.5.Designer.vb) but holds no InitializeComponent in any file, and its code
 ' uses controls no half declares. Written here in its plainest form: the settings tree beside the tab control whose
 ' eleven pages the constructor captures by position (domain, user, default, mapping, BCS, metadata, column store, bulk
-' attribute, list template, select-node, permission – MappingSettingsForm.2.vb ShowTabPage), each page's grids, lists,
+' attribute, list template, select-node, permission – MappingSettingsForm.NodeSelection.vb ShowTabPage), each page's grids, lists,
 ' text boxes and buttons; the tree's root groups; and the handlers the form's files hold and no code joins, joined to
 ' the controls and events their names and arguments name. The controls the other halves declare and the code never
 ' reads are left uncreated; those it reads are created too (the default page's second row). One control under several

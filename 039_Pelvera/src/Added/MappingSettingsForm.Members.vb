@@ -31,7 +31,7 @@ Namespace ActivityLogExport
         Private Const listTempOpt As Integer = ListTemplateNodeIndex
         Private Const DefaultColumnIndex As Integer = 13
 
-        ' The rows of the metadata values list, in the order PopulateMetadataItems adds them (MappingSettingsForm.5.vb).
+        ' The rows of the metadata values list, in the order PopulateMetadataItems adds them (MappingSettingsForm.MetadataItems.vb).
         Private Const intFolderName As Integer = 0
         Private Const intFolderCreatedDate As Integer = 1
         Private Const intFolderModifiedDate As Integer = 2

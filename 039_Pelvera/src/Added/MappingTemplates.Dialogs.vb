@@ -10,7 +10,7 @@ Namespace AppHost
     Public Interface IColumnEditor
     End Interface
 
-    ''' <summary>The column list the mapping editors step through and write back to (MappingSettingsForm.8.vb).</summary>
+    ''' <summary>The column list the mapping editors step through and write back to (MappingSettingsForm.NavigationAndSettings.vb).</summary>
     Public Interface IColumnPage
         Function CanMoveNext() As Boolean
         Function CanMovePrevious() As Boolean
