@@ -48,7 +48,7 @@ Namespace ActivityLogReports
         Private Const templateNodeIndex As Integer = 6
         Private Const targetColumnsNodeIndex As Integer = 7
 
-        ' The rows of the metadata values list, in the order PopulateMetadataItems adds them (PermissionsForm.4.vb).
+        ' The rows of the metadata values list, in the order PopulateMetadataItems adds them (PermissionsForm.MetadataItems.vb).
         Private Const ImportFolderNameIndex As Integer = 0
         Private Const ImportFolderCreatedDateIndex As Integer = 1
         Private Const ImportFolderModifiedDateIndex As Integer = 2
