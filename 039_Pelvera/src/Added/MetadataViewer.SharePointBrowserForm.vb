@@ -5,7 +5,7 @@
 ' DestinationSite webs), the search sources (032's Search.Query of the web's search service), the advanced search
 ' dialog (032's AdvancedSearch under the name SearchRuleApplier), the task's items (TaskSettings.ExportItems and
 ' ReferenceSettings under the names the form reads them by) and the handled controls that no half declares, joined to
-' the controls the designer half (.2.vb) lays out; the add (ClearSelection), which no half holds.
+' the controls the designer half (.InitializeControls.vb) lays out; the add (ClearSelection), which no half holds.
 Imports System.Runtime.CompilerServices
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.UI
