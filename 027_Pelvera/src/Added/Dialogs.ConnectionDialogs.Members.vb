@@ -4,7 +4,7 @@
 '   SharePointClientHost.SharePointConnection2 names it), the connected web (SiteItemInfo: its URL, its connection) and
 '   the CSOM context of that web (SiteContext, a Microsoft.SharePoint.Client.ClientContext with the connection's
 '   credentials);
-' - DdmfP: a site's content as name -> kind (0 folder, 1 file, 2 list, 3 other list item), and its libraries' folders
+' - SiteContentReader: a site's content as name -> kind (0 folder, 1 file, 2 list, 3 other list item), and its libraries' folders
 '   and files (0 folder, 1 file), read through the site's CSOM context;
 ' - AclReader (Partial, ApplicationHost.vb): the CSOM context of a site for a credential, a site's permissions as
 '   principal -> level (0 user given rights directly, 1 read, 2 contribute/edit, 3 design/full control) and its
@@ -86,7 +86,7 @@ Namespace ConnectionTypes
 End Namespace
 
 ''' <summary>A site's content read through its CSOM context (SharePointConnectForm's summaries).</summary>
-Friend NotInheritable Class DdmfP
+Friend NotInheritable Class SiteContentReader
     Private Sub New()
     End Sub
 
@@ -230,7 +230,7 @@ Namespace ReportData
                 Using context As New ClientContext(siteUrl)
                     Dim list As List = context.Web.Lists.GetByTitle(listName)
                     Dim table As New DataTable(listName)
-                    For Each item As ListItem In DdmfP.ListItems(context, list)
+                    For Each item As ListItem In SiteContentReader.ListItems(context, list)
                         If Not withFolders AndAlso item.FileSystemObjectType = FileSystemObjectType.Folder Then Continue For
                         Dim row As DataRow = table.NewRow()
                         For Each value As KeyValuePair(Of String, Object) In item.FieldValues

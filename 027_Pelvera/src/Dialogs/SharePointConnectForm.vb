@@ -159,7 +159,7 @@ Public Class SharePointConnectForm
         Dim errorDescription As String = String.Empty
         Try
 
-            Dim GetListItemResults As Dictionary(Of String, Integer) = DdmfP.__na9f1ad0e20beaf42fa4d0e87(clientContext, errorDescription)
+            Dim GetListItemResults As Dictionary(Of String, Integer) = SiteContentReader.__na9f1ad0e20beaf42fa4d0e87(clientContext, errorDescription)
 
             If String.IsNullOrEmpty(errorDescription) Then
 
@@ -216,7 +216,7 @@ Public Class SharePointConnectForm
         Dim errorDescription As String = String.Empty
         Try
 
-            Dim getfolderResultsummary As Dictionary(Of String, Integer) = DdmfP.__n59a020b73c32bad37074e848(clientContext, errorDescription)
+            Dim getfolderResultsummary As Dictionary(Of String, Integer) = SiteContentReader.__n59a020b73c32bad37074e848(clientContext, errorDescription)
             If String.IsNullOrEmpty(errorDescription) Then
 
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
