@@ -1,7 +1,7 @@
 ' What the other-version check-in options panel (App/Scheduling/CheckInOptionsPanel; the same panel as App/Credentials/
 ' DocumentStatusPanel on another model) calls under hashed names and no file holds, joined to 010's task model member for
 ' member as its built twin (Wizard/Pages/DocumentStatusPage) reads the same options:
-' - xgHCx = the task's file options (010's FileOptions; EzuPT: wDma / __nfe6220c41a8b9192a20b3e31 = DocumentStatus read /
+' - xgHCx = the task's file options (010's FileOptions; FileOptionsAccessor: wDma / __nfe6220c41a8b9192a20b3e31 = DocumentStatus read /
 '   written); App2.FileSettingsTypes = FileOptions (its nested option enums, which MappingWizard/ReportBuilder reads too);
 ' - the lock of the status choice (__nb1107989d6d49927846a8402) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
 '   and b1HBpZ().__n563a59666f82c071646c05a1 = the site account's user (the two macro fields the twin offers);
@@ -15,7 +15,7 @@ Namespace App.Scheduling
     End Class
 
     ''' <summary>The task's file options as the panel reads and writes its document status.</summary>
-    Public Class EzuPT
+    Public Class FileOptionsAccessor
         Private ReadOnly _options As Pelvera.Dockit.Importing.Model.FileOptions
 
         Public Sub New(ByVal options As Pelvera.Dockit.Importing.Model.FileOptions)
@@ -43,8 +43,8 @@ Namespace App2
     Partial Public Class TaskSettings2
         Implements Contracts.ITaskNameSource
 
-        Public Function xgHCx() As App.Scheduling.EzuPT
-            Return New App.Scheduling.EzuPT(FileOptions)
+        Public Function xgHCx() As App.Scheduling.FileOptionsAccessor
+            Return New App.Scheduling.FileOptionsAccessor(FileOptions)
         End Function
 
         Public Function __nb1107989d6d49927846a8402() As Boolean

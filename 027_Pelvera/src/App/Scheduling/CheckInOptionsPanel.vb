@@ -5,7 +5,7 @@ Imports Pelvera.Windows.Application.Logging
 Namespace App.Scheduling
 Friend Class CheckInOptionsPanel
     Dim taskSettings As App2.TaskSettings2
-    Dim fileSettings As EzuPT
+    Dim fileSettings As FileOptionsAccessor
     Friend Sub New(ByVal settings As App2.TaskSettings2)
         taskSettings = settings
         ' This call is required by the designer.
