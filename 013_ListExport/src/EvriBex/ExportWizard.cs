@@ -406,7 +406,7 @@ namespace EvriBex
                     }
 
                     query.Append(b.ar.Ϊ() +
-                                 jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(searchRule.AllKeywords) + b.ar.Ϋ());
+                                 TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(searchRule.AllKeywords) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrEmpty(searchRule.ExactPhrase))
@@ -419,7 +419,7 @@ namespace EvriBex
                     // The exact phrase is passed through two helpers, the inner sfiqp first and
                     // then the outer one, in that order.
                     query.Append(b.ar.ά() +
-                             jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(jDxyR.__nf9f807550aebec68990221df.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
+                             TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(TextUtilities.__nf9f807550aebec68990221df.sfiqp(searchRule.ExactPhrase)) + b.ar.Ϋ());
                 }
 
                 if (!string.IsNullOrWhiteSpace(searchRule.AnyKeyword))
@@ -471,7 +471,7 @@ namespace EvriBex
                     }
 
                     query.Append(b.ar.α() +
-                                 jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
+                                 TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(searchRule.NoneOfTheseWords) + b.ar.Ϋ());
                 }
 
                 //// Construction of Refine by site property and DocumentType
@@ -492,8 +492,8 @@ namespace EvriBex
                 //// Construction of Scope
                 if (!string.IsNullOrEmpty(searchRule.scope) && ValidateSearchScope())
                 {
-                    query.Append(b.ar.β() + jDxyR.__nf9f807550aebec68990221df.sfiqp(b.ar.γ()) +
-                                 b.ar.δ() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(selectedScope) +
+                    query.Append(b.ar.β() + TextUtilities.__nf9f807550aebec68990221df.sfiqp(b.ar.γ()) +
+                                 b.ar.δ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(selectedScope) +
                                  b.ar.Ϋ());
                 }
             } catch (System.Exception whileConstructingQueryError)
@@ -736,11 +736,11 @@ namespace EvriBex
                         {
                             if (string.IsNullOrWhiteSpace(qurey))
                             {
-                                qurey = b.ar.Δ() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey = b.ar.Δ() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                             else
                             {
-                                qurey += b.ar.Ε() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey += b.ar.Ε() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                         }
 
@@ -789,7 +789,7 @@ namespace EvriBex
                         {
                             if (allScopes.SearchRuleSettings.SearchScopeLevel != SearchRuleSettings.SearchScopeLevels.Tenant)
                             {
-                                qurey = query.ToString() + b.ar.Ι() + jDxyR.__nf9f807550aebec68990221df.sfiqp(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
+                                qurey = query.ToString() + b.ar.Ι() + TextUtilities.__nf9f807550aebec68990221df.sfiqp(System.Web.HttpUtility.UrlPathEncode(searchSiteUrl));
                             }
                             else
                             {
@@ -909,8 +909,8 @@ namespace EvriBex
 
             try
             {
-                taskLogWriter.WriteLine(b.ar.vk(), contextInfoString, jDxyR.__nf9f807550aebec68990221df.sfiqp(taskVariableType),
-                                                 jDxyR.__nf9f807550aebec68990221df.sfiqp(variableType), jDxyR.__nf9f807550aebec68990221df.sfiqp(rowLimit), jDxyR.__nf9f807550aebec68990221df.sfiqp(authenticationMode));
+                taskLogWriter.WriteLine(b.ar.vk(), contextInfoString, TextUtilities.__nf9f807550aebec68990221df.sfiqp(taskVariableType),
+                                                 TextUtilities.__nf9f807550aebec68990221df.sfiqp(variableType), TextUtilities.__nf9f807550aebec68990221df.sfiqp(rowLimit), TextUtilities.__nf9f807550aebec68990221df.sfiqp(authenticationMode));
                 // The writer is flushed after every line so that entries survive a crash. A write
                 // failure is logged but does not stop the task.
                 taskLogWriter.Flush();

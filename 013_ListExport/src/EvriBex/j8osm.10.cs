@@ -51,8 +51,8 @@ namespace EvriBex
                     // the format string of bg.akk() in this exact order.
                     jy.WriteLine(
                         bg.akk(), IpAddress,
-                        jDxyR.__nf9f807550aebec68990221df.sfiqp(la), jDxyR.__nf9f807550aebec68990221df.sfiqp(kq), jDxyR.__nf9f807550aebec68990221df.sfiqp(E1WXf), jDxyR.__nf9f807550aebec68990221df.sfiqp(kt), jDxyR.__nf9f807550aebec68990221df.sfiqp(lf), jDxyR.__nf9f807550aebec68990221df.sfiqp(ku), jDxyR.__nf9f807550aebec68990221df.sfiqp(ld),
-                        jDxyR.__nf9f807550aebec68990221df.sfiqp(lc), jDxyR.__nf9f807550aebec68990221df.sfiqp(bWxRE), jDxyR.__nf9f807550aebec68990221df.sfiqp(xmw2z), jDxyR.__nf9f807550aebec68990221df.sfiqp(lj), jDxyR.__nf9f807550aebec68990221df.sfiqp(kx), jDxyR.__nf9f807550aebec68990221df.sfiqp(OOkLy));
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq), TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld),
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx), TextUtilities.__nf9f807550aebec68990221df.sfiqp(OOkLy));
 
                     jy.Flush();
                     // A negative bWxRE or a non-empty xmw2z marks the list as failed. That bumps
@@ -98,11 +98,11 @@ namespace EvriBex
                 if (jz != null)
                 {
                     jz.WriteLine(bg.akh(),
-                    IpAddress, jDxyR.__nf9f807550aebec68990221df.sfiqp(la), jDxyR.__nf9f807550aebec68990221df.sfiqp(kq),
-                    jDxyR.__nf9f807550aebec68990221df.sfiqp(E1WXf), jDxyR.__nf9f807550aebec68990221df.sfiqp(kt), jDxyR.__nf9f807550aebec68990221df.sfiqp(lf),
-                    jDxyR.__nf9f807550aebec68990221df.sfiqp(ku), jDxyR.__nf9f807550aebec68990221df.sfiqp(ld.Replace(bg.aki(), "")),
-                    jDxyR.__nf9f807550aebec68990221df.sfiqp(lc), jDxyR.__nf9f807550aebec68990221df.sfiqp(bWxRE), jDxyR.__nf9f807550aebec68990221df.sfiqp(xmw2z),
-                    jDxyR.__nf9f807550aebec68990221df.sfiqp(lj), jDxyR.__nf9f807550aebec68990221df.sfiqp(kx));
+                    IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kq),
+                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lf),
+                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(ld.Replace(bg.aki(), "")),
+                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lc), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z),
+                    TextUtilities.__nf9f807550aebec68990221df.sfiqp(lj), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kx));
                     jz.Flush();
                 }
             }
@@ -136,9 +136,9 @@ namespace EvriBex
                             // Each name and value is followed by the IpAddress string, and the
                             // line ends with a final field (bg.aip() for the header, the file for
                             // data rows).
-                            ka.Write(jDxyR.__nf9f807550aebec68990221df.sfiqp(col.ColumnName) + IpAddress);
+                            ka.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(col.ColumnName) + IpAddress);
                         }
-                        ka.WriteLine(jDxyR.__nf9f807550aebec68990221df.sfiqp(bg.aip()));
+                        ka.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(bg.aip()));
                         kd = false;
                     }
 
@@ -146,9 +146,9 @@ namespace EvriBex
                     {
                         // Values are taken in the table's column order, so they line up with the
                         // header written from the same table.
-                        ka.Write(jDxyR.__nf9f807550aebec68990221df.sfiqp(row[col]) + IpAddress);
+                        ka.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(row[col]) + IpAddress);
                     }
-                    ka.WriteLine(jDxyR.__nf9f807550aebec68990221df.sfiqp(file));
+                    ka.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(file));
                     ka.Flush();
                 }
             }
@@ -174,9 +174,9 @@ namespace EvriBex
                 if (YPqf0Z != null)
                 {
                     YPqf0Z.WriteLine(bg.ake(),
-                        IpAddress, jDxyR.__nf9f807550aebec68990221df.sfiqp(la), jDxyR.__nf9f807550aebec68990221df.sfiqp(QHQfc),
-                        jDxyR.__nf9f807550aebec68990221df.sfiqp(E1WXf), jDxyR.__nf9f807550aebec68990221df.sfiqp(kt),
-                        jDxyR.__nf9f807550aebec68990221df.sfiqp(ku), jDxyR.__nf9f807550aebec68990221df.sfiqp(lk));
+                        IpAddress, TextUtilities.__nf9f807550aebec68990221df.sfiqp(la), TextUtilities.__nf9f807550aebec68990221df.sfiqp(QHQfc),
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(E1WXf), TextUtilities.__nf9f807550aebec68990221df.sfiqp(kt),
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(ku), TextUtilities.__nf9f807550aebec68990221df.sfiqp(lk));
                     YPqf0Z.Flush();
                 }
             }

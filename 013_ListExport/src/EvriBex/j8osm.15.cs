@@ -815,7 +815,7 @@ namespace EvriBex
                                 // loaded already.
                                 if (listName == string.Empty || (((string.Compare(listName, KSsPu, true,
                                     CultureInfo.InvariantCulture) != 0) &&
-                                    !jDxyR.__nf9f807550aebec68990221df.__n23ba5b2611ecc51b6cc8f592(KSsPu.ToLower(), listName.ToLower() + b.ar.air()))))
+                                    !TextUtilities.__nf9f807550aebec68990221df.__n23ba5b2611ecc51b6cc8f592(KSsPu.ToLower(), listName.ToLower() + b.ar.air()))))
                                 {
                                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(true);
                                     dw = b.ar.ais();

@@ -6,7 +6,7 @@ namespace EvriBex
     using __n8831e52a606fea458d2c00e5;
     using __na20a411797ef57c2117596ae;
     using __n9571a7e38acef1757c493517;
-    using jDxyR;
+    using TextUtilities;
     using Lrplb;
     using t;
     using System;

@@ -45,7 +45,7 @@ namespace a
                             {
                                 // A null field or a null property value skips the parse entirely,
                                 // which leaves hc unchanged and records no message.
-                                if (createdField != null && folder.ListItemProperties[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)] != null)
+                                if (createdField != null && folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)] != null)
                                 {
                                     try
                                     {
@@ -54,11 +54,11 @@ namespace a
                                         // only sees errors from reading the property or from
                                         // ToString. dateText is still empty at this point, so the
                                         // logged text carries no value.
-                                        System.DateTime.TryParse(folder.ListItemProperties[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)].ToString(), out hc);
+                                        System.DateTime.TryParse(folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)].ToString(), out hc);
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         qPBhn = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -105,7 +105,7 @@ namespace a
                                 // On a failed parse the date falls back to MinValue and message is
                                 // set. That non-empty message is what triggers the alternate-date
                                 // step below.
-                                message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                 qPBhn = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -141,7 +141,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FolderCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         // Unlike the other parse failures, alternateApplied is not
                                         // reset here. It is still false from the method start,
                                         // because the created block runs first.
@@ -238,17 +238,17 @@ namespace a
 
                             if (jt.E8jkU.TryGetValue(bo.bnu(), out modifiedField))
                             {
-                                if (modifiedField != null && folder.ListItemProperties[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)] != null)
+                                if (modifiedField != null && folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)] != null)
                                 {
                                     try
                                     {
                                         // A failed TryParse sets he to MinValue without a message,
                                         // so no alternate date is tried for it.
-                                        System.DateTime.TryParse(folder.ListItemProperties[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)].ToString(), out he);
+                                        System.DateTime.TryParse(folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)].ToString(), out he);
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         hd = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -281,7 +281,7 @@ namespace a
                             }
                             catch (System.Exception ex)
                             {
-                                message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                 hd = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -310,7 +310,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FolderModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         hd = System.DateTime.MinValue;
                                         // Here alternateApplied is reset on failure, unlike the
                                         // created column-mapping path.
@@ -412,14 +412,14 @@ namespace a
 
                             if (jt.E8jkU.TryGetValue(bo.bnj(), out lastUpdatedField))
                             {
-                                if (lastUpdatedField != null && folder.ListItemProperties[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(lastUpdatedField.InternalName)] != null)
+                                if (lastUpdatedField != null && folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(lastUpdatedField.InternalName)] != null)
                                 {
                                     try
                                     {
                                         // TryParse failure leaves hf at MinValue without a
                                         // message. A null field or property leaves hf and hg
                                         // untouched.
-                                        System.DateTime.TryParse(folder.ListItemProperties[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(lastUpdatedField.InternalName)].ToString(), out hf);
+                                        System.DateTime.TryParse(folder.ListItemProperties[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(lastUpdatedField.InternalName)].ToString(), out hf);
                                     }
                                     catch (System.Exception ex)
                                     {
@@ -460,7 +460,7 @@ namespace a
                             }
                             catch (System.Exception ex)
                             {
-                                message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                 hg = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -490,7 +490,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         hg = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -638,7 +638,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.DiscussionBoardLastUpdatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         hg = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -736,18 +736,18 @@ namespace a
                             // stands on entry. Nothing is read from the server.
                             if (jt.E8jkU.TryGetValue(bo.aus(), out createdField))
                             {
-                                if (createdField != null && (RRfUNZ[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)] != null))
+                                if (createdField != null && (RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)] != null))
                                 {
 
                                     try
                                     {
                                         // TryParse failure sets l1yHZ to MinValue without a
                                         // message.
-                                        System.DateTime.TryParse(RRfUNZ[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)].ToString(), out l1yHZ);
+                                        System.DateTime.TryParse(RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(createdField.InternalName)].ToString(), out l1yHZ);
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         YU5yFZ = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -777,7 +777,7 @@ namespace a
                             }
                             catch (System.Exception ex)
                             {
-                                message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                 YU5yFZ = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -806,7 +806,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FileCreatedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         YU5yFZ = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }
@@ -899,17 +899,17 @@ namespace a
                             // Nothing is read from the server.
                             if (jt.E8jkU.TryGetValue(bo.aut(), out modifiedField))
                             {
-                                if (modifiedField != null && (RRfUNZ[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)] != null))
+                                if (modifiedField != null && (RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)] != null))
                                 {
 
                                     try
                                     {
                                         // A failed TryParse sets hb to MinValue without a message.
-                                        System.DateTime.TryParse(RRfUNZ[jDxyR.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)].ToString(), out hb);
+                                        System.DateTime.TryParse(RRfUNZ[TextUtilities.__n66bd94bb5555c071efd6c080.__nf642d4821b67aa20eb580cb8(modifiedField.InternalName)].ToString(), out hb);
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         ha = System.DateTime.MinValue;
                                         alternateApplied = false;
 
@@ -939,7 +939,7 @@ namespace a
                             }
                             catch (System.Exception ex)
                             {
-                                message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                 ha = System.DateTime.MinValue;
                                 alternateApplied = false;
                             }
@@ -968,7 +968,7 @@ namespace a
                                     }
                                     catch (System.Exception ex)
                                     {
-                                        message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
+                                        message = bo.bgu() + gf.MetadataSettings.FileModifiedDate + bo.bna() + ex.Message + bo.avd() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateText);
                                         ha = System.DateTime.MinValue;
                                         alternateApplied = false;
                                     }

@@ -11,7 +11,7 @@
 '   AddGridViewRowCallBack, InsertGridViewRowCallBack, ClearGridCallBack, a column add), SheetReader.PNbtMZ = 027's
 '   Contracts.ConnectionStringBuilder (an activity log's OLE DB connection string) and SourceType (the content type and
 '   column kinds of the library settings: 0 reused, 2 partly reused, as the built viewer reads them);
-' - ValueFormatter (project import) = 027's jDxyR.FilterQuoter, a row filter's quoted value;
+' - ValueFormatter (project import) = 027's TextUtilities.FilterQuoter, a row filter's quoted value;
 ' - c.LookupDialog: the built data file viewer DataFileViewerDialog (dtw = DataFilePageReader, dtx =
 '   PrepareRowCountByItself, sACVt = UpdateItemsMode, xphEZZ = IsUpdateMode, as the built viewer sets them);
 ' - ExportTaskViews.ay: the row writers' contract (the built viewer's private IActivityHandler, other member names), and

@@ -394,13 +394,13 @@ namespace nxZDiZ
                 // The file is overwritten, not appended, and written as UTF-16. The header has
                 // eight columns, in the same order as the values written in ZmeCY and YvqDpZ.
                 gj = new StreamWriter(vnGfXZ + u.wx(), false, Encoding.Unicode);
-                gj.WriteLine((jDxyR.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xa())
-                            + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xc())));
+                gj.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
+                            + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
                 gj.Flush();
 
                 gk = new StreamWriter(vnGfXZ + u.xd(), false, Encoding.Unicode);
-                gk.WriteLine((jDxyR.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xa())
-                               + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + jDxyR.__nf9f807550aebec68990221df.sfiqp(u.xc())));
+                gk.WriteLine((TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wy()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.О()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.wz()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xa())
+                               + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xb()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.ts()) + delimiter + TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.xc())));
                 gk.Flush();
 
                 // The problematic items file gets no header here. Its header depends on the row's
@@ -589,9 +589,9 @@ namespace nxZDiZ
 
                 if (gj != null)
                 {
-                    gj.WriteLine(u.wq(), Delimiter, jDxyR.__nf9f807550aebec68990221df.sfiqp(hb), jDxyR.__nf9f807550aebec68990221df.sfiqp(gz),
-                        jDxyR.__nf9f807550aebec68990221df.sfiqp(hd), jDxyR.__nf9f807550aebec68990221df.sfiqp(bWxRE), jDxyR.__nf9f807550aebec68990221df.sfiqp(xmw2z),  
-                        jDxyR.__nf9f807550aebec68990221df.sfiqp(ha), jDxyR.__nf9f807550aebec68990221df.sfiqp(he), jDxyR.__nf9f807550aebec68990221df.sfiqp(hf));
+                    gj.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z),  
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
                     gj.Flush();
 
                     // A negative result code or any message text counts as a failure. Such an item
@@ -641,9 +641,9 @@ namespace nxZDiZ
 
                 if (gk != null)
                 {
-                    gk.WriteLine(u.wq(), Delimiter, jDxyR.__nf9f807550aebec68990221df.sfiqp(hb), jDxyR.__nf9f807550aebec68990221df.sfiqp(gz),
-                        jDxyR.__nf9f807550aebec68990221df.sfiqp(hd), jDxyR.__nf9f807550aebec68990221df.sfiqp(bWxRE), jDxyR.__nf9f807550aebec68990221df.sfiqp(xmw2z), 
-                        jDxyR.__nf9f807550aebec68990221df.sfiqp(ha), jDxyR.__nf9f807550aebec68990221df.sfiqp(he), jDxyR.__nf9f807550aebec68990221df.sfiqp(hf));
+                    gk.WriteLine(u.wq(), Delimiter, TextUtilities.__nf9f807550aebec68990221df.sfiqp(hb), TextUtilities.__nf9f807550aebec68990221df.sfiqp(gz),
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(hd), TextUtilities.__nf9f807550aebec68990221df.sfiqp(bWxRE), TextUtilities.__nf9f807550aebec68990221df.sfiqp(xmw2z), 
+                        TextUtilities.__nf9f807550aebec68990221df.sfiqp(ha), TextUtilities.__nf9f807550aebec68990221df.sfiqp(he), TextUtilities.__nf9f807550aebec68990221df.sfiqp(hf));
                     gk.Flush();
                 }
             }
@@ -677,20 +677,20 @@ namespace nxZDiZ
                     {
                         foreach (DataColumn dc in dr.Table.Columns)
                         {
-                            gl.Write(jDxyR.__nf9f807550aebec68990221df.sfiqp(dc.ColumnName) + Delimiter);
+                            gl.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(dc.ColumnName) + Delimiter);
                         }
-                        gl.WriteLine(jDxyR.__nf9f807550aebec68990221df.sfiqp(u.Ы()));
+                        gl.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(u.Ы()));
 
                         gn = false;
                     }
 
                     foreach (DataColumn dc in dr.Table.Columns)
                     {
-                        gl.Write(jDxyR.__nf9f807550aebec68990221df.sfiqp(dr[dc]) + Delimiter);
+                        gl.Write(TextUtilities.__nf9f807550aebec68990221df.sfiqp(dr[dc]) + Delimiter);
                     }
 
                     // The exception message fills the last column, under the u.Ы() header.
-                    gl.WriteLine(jDxyR.__nf9f807550aebec68990221df.sfiqp(exceptionMsg));
+                    gl.WriteLine(TextUtilities.__nf9f807550aebec68990221df.sfiqp(exceptionMsg));
                     gl.Flush();
                 }
             }
@@ -903,7 +903,7 @@ namespace nxZDiZ
                                 // escaped, so the update keeps the current definition and only
                                 // changes the listed values.
                                 batch.Append((attribute.Name + u.vy()
-                                    + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(attribute.Value) + u.vz()));
+                                    + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(attribute.Value) + u.vz()));
                             }
 
                             batch.Append(u.wa());

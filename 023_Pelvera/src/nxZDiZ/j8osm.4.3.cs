@@ -306,7 +306,7 @@ namespace nxZDiZ
                     string[] parts = null;
                     if(value.StartsWith(u.ajs()) && value.EndsWith(u.ajs()))
                     {
-                        parts = jDxyR.__n66bd94bb5555c071efd6c080.disuv(value);
+                        parts = TextUtilities.__n66bd94bb5555c071efd6c080.disuv(value);
                     }
                     else
                     {
@@ -488,7 +488,7 @@ namespace nxZDiZ
                                 }
                                 catch(Exception ex)
                                 {
-                                    createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(createdDateValue);
+                                    createdDateError = u.zh() + fl.Metadata.FileCreatedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(createdDateValue);
                                     YU5yFZ = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
@@ -608,7 +608,7 @@ namespace nxZDiZ
                                 }
                                 catch(Exception ex)
                                 {
-                                    modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(modifiedDateValue);
+                                    modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(modifiedDateValue);
                                     ei = DateTime.MinValue;
                                     
                                     LzuhVZ = kp(LzuhVZ, modifiedDateError);

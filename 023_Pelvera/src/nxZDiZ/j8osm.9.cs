@@ -133,7 +133,7 @@ namespace nxZDiZ
                         }
                         // The built expression is written back onto the rule object, so later
                         // passes see a filled InternalRule and take the first branch instead.
-                        updateRules.InternalRule = subRule.Relation + u.zh() + subRule.InternalName + u.aah() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
+                        updateRules.InternalRule = subRule.Relation + u.zh() + subRule.InternalName + u.aah() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRule.Value);
                         filter.Append(updateRules.InternalRule + u.vz());
                     }
 
@@ -265,22 +265,22 @@ namespace nxZDiZ
                                             // the start, or at both ends, depending on the
                                             // operator. All three use the same comparison text,
                                             // u.zk().
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value + u.to());
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value + u.to());
                                         }
                                         else if (subRules.Operator == u.zl())
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value);
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value);
                                         }
                                         else if (subRules.Operator == u.zm())
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to());
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to());
                                         }
                                         else if (subRules.Operator == u.zn())
                                         {
                                             // This builds three alternatives in one group, each
                                             // testing the same column against a differently
                                             // wrapped value.
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to()) + u.zt();
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zo() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.zp() + subRules.Value + u.zq()) + u.zr() + subRules.InternalName + u.zs() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value) + u.zr() + subRules.InternalName + u.zk() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(u.to() + subRules.Value + u.to()) + u.zt();
                                         }
                                         else if (field.__nb0abfb095c5eae6afe17cf63() == u.xo() && DateTime.TryParse(subRules.Value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out DateTime dateTime) == true)
                                         {
@@ -294,7 +294,7 @@ namespace nxZDiZ
                                         }
                                         else
                                         {
-                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
+                                            rule.InternalRule = rule.InternalRule + subRules.Relation + u.zh() + subRules.InternalName + u.zi() + subRules.Operator + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(subRules.Value);
                                         }
                                     }
                                     else
@@ -523,7 +523,7 @@ namespace nxZDiZ
                     {
                         if (dateRule.nq)
                         {
-                            string createdToken = u.yr() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateRule.np);
+                            string createdToken = u.yr() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateRule.np);
                             if (expression.Contains(createdToken))
                             {
                                 DateTime CreatedDate = DateTime.Now;
@@ -543,7 +543,7 @@ namespace nxZDiZ
                         }
                         else
                         {
-                            string modifiedToken = u.yt() + jDxyR.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateRule.np);
+                            string modifiedToken = u.yt() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(dateRule.np);
                             if (expression.Contains(modifiedToken))
                             {
                                 DateTime ModifiedDate = DateTime.Now;

@@ -82,7 +82,7 @@ Partial Class ActivityLogView
                     For Each drHistory As DataRow In dtHistoryData.Rows
                         ' Versioning rows are matched to a library by its URL. The URL is quoted
                         ' before it goes into the filter expression.
-                        Dim drHistoryValues() As DataRow = dtVersioningHistory.Select(Strings2.TaskHistoryFilterPrefix() & jDxyR.FilterQuoter.Quote(drHistory(Strings2.UrlColumn())))
+                        Dim drHistoryValues() As DataRow = dtVersioningHistory.Select(Strings2.TaskHistoryFilterPrefix() & TextUtilities.FilterQuoter.Quote(drHistory(Strings2.UrlColumn())))
 
                         Dim intSuccessScheduledFolders As Integer = 0
                         Dim intFailureScheduledFolders As Integer = 0

@@ -86,7 +86,7 @@ Namespace ActivityData
     End Class
 End Namespace
 
-Namespace jDxyR
+Namespace TextUtilities
     Partial Public NotInheritable Class FilterQuoter
         ' Quote: Added/TaskWizard.Pages.vb.
         Public Shared Function QuoteValue(ByVal value As Object) As String

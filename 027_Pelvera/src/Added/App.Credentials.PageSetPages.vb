@@ -5,7 +5,7 @@
 '   AdvancedFilterPage): WizardContext.GetFilter = the filter kept on the context (010's task model holds no such list),
 '   GetSettings = the task's mapping template and metadata file, GetSourceTable = the rows of that file as the task
 '   page loaded them (020's MetadataFileHelper); FilterBuilding.FilterQuoter/FilterEscaper = a quoted value and a value
-'   with the filter wildcards escaped (DataTable filter syntax, as jDxyR.FilterQuoter quotes); TextUtility.
+'   with the filter wildcards escaped (DataTable filter syntax, as TextUtilities.FilterQuoter quotes); TextUtility.
 '   CountOccurrences; the page base's HighlightControl (focus and select the control) and SetDescriptionVisible.
 ' - ImportSourcePage (the source file page: an Excel or crawler file, its sheet, its columns; its twin in TaskWizard2 is
 '   ExcelMetadataPage): SourceModels.ImportWizard.GetImportManager = the wizard's import, an ApplicationHost.Document

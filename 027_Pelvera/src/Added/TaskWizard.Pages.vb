@@ -427,7 +427,7 @@ Namespace LoggerProvider
 
 End Namespace
 
-Namespace jDxyR
+Namespace TextUtilities
 
     Partial Public NotInheritable Class FilterQuoter
         Public Shared Function Quote(ByVal value As Object) As String

@@ -352,7 +352,7 @@ Namespace App.Credentials
                             Try
                                 ' Only the first source row whose property name matches is used.
                                 ' The value is quoted before it goes into the filter expression.
-                                lSourceRows = lResultTaskDataTable.Select(Strings2.PropertyNameFilterStart() & jDxyR.FilterQuoter.Quote(lResultMatadataDataRow(Strings2.MetadataPropertyNameColumn())))
+                                lSourceRows = lResultTaskDataTable.Select(Strings2.PropertyNameFilterStart() & TextUtilities.FilterQuoter.Quote(lResultMatadataDataRow(Strings2.MetadataPropertyNameColumn())))
                                 If lSourceRows IsNot Nothing And lSourceRows.Length > 0 Then
                                     lSourceRow = lSourceRows(0)
 
@@ -444,7 +444,7 @@ Namespace App.Credentials
                             ' Only the multi-level path normalizes the property name before the
                             ' lookup. The placeholder row below keeps the raw metadata name.
                             lCurrentPropertyName = ConnectionTypes.ClientConnection.NormalizePropertyName(lCurrentPropertyName)
-                            lSourceRows = lResultTaskDataTable.Select(Strings2.SubPropertyNameFilterStart() & jDxyR.FilterQuoter.Quote(lCurrentPropertySubName) & Strings2.PropertyNameFilterJoin() & jDxyR.FilterQuoter.Quote(lCurrentPropertyName))
+                            lSourceRows = lResultTaskDataTable.Select(Strings2.SubPropertyNameFilterStart() & TextUtilities.FilterQuoter.Quote(lCurrentPropertySubName) & Strings2.PropertyNameFilterJoin() & TextUtilities.FilterQuoter.Quote(lCurrentPropertyName))
 
                             If lSourceRows IsNot Nothing And lSourceRows.Length > 0 Then
                                 lSourceRow = lSourceRows(0)

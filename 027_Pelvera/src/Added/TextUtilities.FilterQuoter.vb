@@ -1,4 +1,4 @@
-Namespace jDxyR
+Namespace TextUtilities
 
     ''' <summary>
     ''' A value in single quotes, inner quotes doubled, for DataTable filters and status texts: 017's
