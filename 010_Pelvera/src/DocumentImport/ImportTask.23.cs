@@ -4,7 +4,7 @@ using System.Data;
 using System.IO;
 using System.Linq;
 using System.Text.RegularExpressions;
-using NroIQZ;
+using SharedControls;
 using Pelvera.Dockit.Importing.ProcessManagement;
 using Pelvera.Windows.Application.Logging;
 using Pelvera.Windows.Application.Text;

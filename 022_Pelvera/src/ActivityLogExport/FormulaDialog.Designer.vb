@@ -45,7 +45,7 @@ Partial Class FormulaDialog
         Me.lblColumnName = New System.Windows.Forms.Label()
         Me.FunctionButton = New System.Windows.Forms.Button()
         Me.SplitContainer2 = New System.Windows.Forms.SplitContainer()
-        Me.textEditor = New NroIQZ.FormulaTextEditor()
+        Me.textEditor = New SharedControls.FormulaTextEditor()
         Me.OKButton = New System.Windows.Forms.Button()
         Me.CancelButton = New System.Windows.Forms.Button()
         Me.FormulaMenuStrip.SuspendLayout()
@@ -338,7 +338,7 @@ Partial Class FormulaDialog
     Friend WithEvents IfToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SplitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents lblColumnName As System.Windows.Forms.Label
-    Friend WithEvents textEditor As NroIQZ.FormulaTextEditor
+    Friend WithEvents textEditor As SharedControls.FormulaTextEditor
     Friend WithEvents QuestionImage As System.Windows.Forms.PictureBox
 End Class
 End Namespace

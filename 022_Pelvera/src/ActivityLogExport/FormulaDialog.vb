@@ -1,6 +1,6 @@
 #Region "Imports"
 Imports System.Text.RegularExpressions
-Imports NroIQZ
+Imports SharedControls
 Imports Pelvera.DocKIT.Controls
 #End Region
 

@@ -1,7 +1,7 @@
 ' What the formula dialog (ActivityLogExport/FormulaDialog) names and no file of the first commit holds: its editor
-' NroIQZ.FormulaTextEditor, 020's formula editor (ActivityViews.FormulaEditor) under that name, and its string table
+' SharedControls.FormulaTextEditor, 020's formula editor (ActivityViews.FormulaEditor) under that name, and its string table
 ' AdvGridStringResources_Responder (each member returns its own name, a placeholder).
-Namespace NroIQZ
+Namespace SharedControls
 
     Public Class FormulaTextEditor
         Inherits ActivityViews.FormulaEditor

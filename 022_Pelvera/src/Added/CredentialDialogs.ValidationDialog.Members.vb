@@ -1,13 +1,13 @@
 ' What the formula validator (CredentialDialogs/ValidationDialog, the fuller twin of Dialogs/validatorDialog) calls and
 ' no file of the first commit holds, written from its callers:
-' - its grid: NroIQZ.ErrorDataGrid / FormulaColumn / ErrorRowSource = 017's tree grid (TreeGridView, TreeGridColumn,
+' - its grid: SharedControls.ErrorDataGrid / FormulaColumn / ErrorRowSource = 017's tree grid (TreeGridView, TreeGridColumn,
 '   TreeGridRow; 027's twin MappingValidationDialog names them ValidationGridView / FormulaColumn / RowBindingSource);
 '   ErrorRows are the grid's top rows (each an item, its ErrorRows the steps of the evaluation); DealyedAutoSizeColumns
 '   is raised once rows have been added, so the dialog sizes the columns to the results;
 ' - its evaluator nxZDiZ.DestinationClient stands in 027 (Added/For022.ValidationDialog.DestinationClient.vb);
 ' - ItemLocator: the rows of the task's lookup file whose file location column holds the item.
 
-Namespace NroIQZ
+Namespace SharedControls
 
     ''' <summary>The validator's result grid: 017's tree grid whose top rows are ErrorRowSource rows.</summary>
     Public Class ErrorDataGrid

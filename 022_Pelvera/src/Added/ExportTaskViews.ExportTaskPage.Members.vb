@@ -2,7 +2,7 @@
 ' UpdateTaskActivityViewer) names and no file of the first commit holds, joined to the built classes that do the same
 ' under other names:
 ' - its base AppHost.__nc3601d0239e189703d00cf4d = the viewers' base Pelvera.DMS.Controls.TaskActivityViewerBase, and
-'   NroIQZ.X04Xc = its page contract IActivityPageView (both renamed in the page); the base's members under the names
+'   SharedControls.X04Xc = its page contract IActivityPageView (both renamed in the page); the base's members under the names
 '   the page calls (its page list, the save and log-folder switches, the cancel flag and the host's progress window);
 ' - the page types: __neca58f4f5e79f521473f012b, FilterableGridSection and WebSection = 020's AdvancedActivityPageView,
 '   FilterableActivityPageView and ActivityPageBrowserView with their banner and footer texts in reach; (project imports)

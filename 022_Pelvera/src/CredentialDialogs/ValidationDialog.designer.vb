@@ -37,8 +37,8 @@ Partial Class ValidationDialog
         Me.Label3 = New System.Windows.Forms.Label()
         Me.ColumnsComboBox = New System.Windows.Forms.ComboBox()
         Me.Label4 = New System.Windows.Forms.Label()
-        Me.ErrorGridView = New NroIQZ.ErrorDataGrid()
-        Me.Formula = New NroIQZ.FormulaColumn()
+        Me.ErrorGridView = New SharedControls.ErrorDataGrid()
+        Me.Formula = New SharedControls.FormulaColumn()
         Me.Value = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.Remarks = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.BannerPanel.SuspendLayout()
@@ -262,11 +262,11 @@ Partial Class ValidationDialog
     Friend WithEvents ValidateButton As System.Windows.Forms.Button
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents ItemsListBox As System.Windows.Forms.CheckedListBox
-    Friend WithEvents ErrorGridView As NroIQZ.ErrorDataGrid
+    Friend WithEvents ErrorGridView As SharedControls.ErrorDataGrid
     Private WithEvents ValidatorimageList As System.Windows.Forms.ImageList
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents Formula As NroIQZ.FormulaColumn
+    Friend WithEvents Formula As SharedControls.FormulaColumn
     Friend WithEvents Value As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents Remarks As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents Label3 As System.Windows.Forms.Label

@@ -34,7 +34,7 @@ Public Class ValidationDialog
 
     Private destinationTable As DataTable
     Private Destds As New DataSet
-    Private errorRowSource As New NroIQZ.ErrorRowSource
+    Private errorRowSource As New SharedControls.ErrorRowSource
 
 
     Private hasError As Boolean = False
@@ -213,7 +213,7 @@ Public Class ValidationDialog
 
         End Try
     End Sub
-    Private Sub ErrorGridView_DealyedAutoSizeColumns(ByVal sender As Object, ByVal e As NroIQZ.GridResizeEventArgs) Handles ErrorGridView.DealyedAutoSizeColumns
+    Private Sub ErrorGridView_DealyedAutoSizeColumns(ByVal sender As Object, ByVal e As SharedControls.GridResizeEventArgs) Handles ErrorGridView.DealyedAutoSizeColumns
         Me.ErrorGridView.AutoResizeColumns()
     End Sub
 

@@ -440,7 +440,7 @@ namespace nxZDiZ
             try
             {
                 string strValue = string.Empty;
-                foreach (NroIQZ.cx3Pl child in NroIQZ.__n4a0b8d38580673a47dc1a55d.S3kjO(token))
+                foreach (SharedControls.cx3Pl child in SharedControls.__n4a0b8d38580673a47dc1a55d.S3kjO(token))
                 {
                     strValue += child.sLAwDZ();
                 }

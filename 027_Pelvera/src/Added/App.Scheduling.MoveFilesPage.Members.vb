@@ -10,7 +10,7 @@
 '   twin's); AppPaths.GetDefaultMoveFolder = the backup folder (the twin's fallback);
 ' - ClientDeploymentTaskSettings: the navigator as the page casts it (holder of the task's settings and of the wizard's
 '   application environment, 020's ITaskWizard); the page's GetUIBuilder (its navigator) and AllowToSort;
-' - the NroIQZ page base's SetPageTitle/SetPageDescription (as ReportData's page base has them).
+' - the SharedControls page base's SetPageTitle/SetPageDescription (as ReportData's page base has them).
 Namespace App.Scheduling
 
     Public Interface ClientDeploymentTaskSettings
@@ -34,7 +34,7 @@ Namespace App.Scheduling
 
 End Namespace
 
-Namespace NroIQZ
+Namespace SharedControls
 
     Partial Public Class WizardPageBase
         ''' <summary>The page's banner title (ViewTitle).</summary>

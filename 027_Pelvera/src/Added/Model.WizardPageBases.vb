@@ -1,5 +1,5 @@
 ' The wizard page base under the further names the other version's pages inherit
-' (ReportData, Controls2, NroIQZ): each is 017's WizardFramework.WizardPageBase, with the page
+' (ReportData, Controls2, SharedControls): each is 017's WizardFramework.WizardPageBase, with the page
 ' lifecycle (UpdateView, DoesPageContainValidData, Update) those pages override.
 Namespace ReportData
 
@@ -79,7 +79,7 @@ Namespace Controls2
 
 End Namespace
 
-Namespace NroIQZ
+Namespace SharedControls
 
     Public Class WizardPageBase
         Inherits WizardFramework.WizardPageBase

@@ -550,7 +550,7 @@ Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(Imp
 		DateFormat=FormatSource.cwk.csq;
 	TimeFormat=FormatSource.cwk.EcG1CZ;
 				}
-			foreach(NroIQZ.TextSegment segment in NroIQZ.TextSplitter.S3kjO(source))
+			foreach(SharedControls.TextSegment segment in SharedControls.TextSplitter.S3kjO(source))
 				{
 		text+=segment.sLAwDZ();
 				}

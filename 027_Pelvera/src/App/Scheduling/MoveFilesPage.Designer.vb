@@ -1,7 +1,7 @@
 Namespace App.Scheduling
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MoveFilesPage
-    Inherits NroIQZ.WizardPageBase
+    Inherits SharedControls.WizardPageBase
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  

@@ -9,7 +9,7 @@ Imports __nd696e69bc17857f94b8e2375
 
 Namespace App.Scheduling
 Friend Class MoveFilesPage
-    Inherits NroIQZ.WizardPageBase
+    Inherits SharedControls.WizardPageBase
 
 #Region " Move Section - Move Properties and Methods "
 
