@@ -22,7 +22,7 @@ Namespace ScheduleDialogs
         End Sub
     End Class
 
-    Public Class SsmaA
+    Public Class ScheduleAdvancedDialog
         Inherits Pelvera.Windows.Application.Schedule.ScheduleAdvancedOptionsDialog
 
         Public Sub New(ByVal settings As Pelvera.Windows.Application.Schedule.IScheduleAdvancedOptions)

@@ -583,7 +583,7 @@ Namespace ExportWizard
         End Sub
 
         Private Sub StartTimeSettingsButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles StartTimeSettingsButton.Click
-            Dim scheduleAdvancedSettings As New ScheduleDialogs.SsmaA(currentTask.ScheduleSettings)
+            Dim scheduleAdvancedSettings As New ScheduleDialogs.ScheduleAdvancedDialog(currentTask.ScheduleSettings)
             scheduleAdvancedSettings.DoDataExchange(True)
             If scheduleAdvancedSettings.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
                 Me.Refresh()
