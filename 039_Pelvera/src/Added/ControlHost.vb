@@ -124,7 +124,7 @@ Namespace ControlHost
 
     End Class
 
-    Public NotInheritable Class yl32J
+    Public NotInheritable Class WindowPaintLock
 
         Private Sub New()
         End Sub
