@@ -86,7 +86,7 @@ Public Class BulkWebTaskTests
         Dim finished As Boolean = ListUpdater.Startup.Run({"publish", "PublishBatch", "BatchTask"})
         timer.Dispose()
 
-        Assert.Equal({"ExportViewDh", "Hrmy4Z", "Csh83Z", "SharePointOptionsPage", "ExportVersionPage", "AuthenticationSchedulePage"}, pages)
+        Assert.Equal({"ExportViewDh", "WebCopySitePage", "BatchFileStepPage", "SharePointOptionsPage", "ExportVersionPage", "AuthenticationSchedulePage"}, pages)
         Assert.True(finished)
         Assert.True(File.Exists(TaskSettings.GetTaskLevelSetting("PublishBatch", "BatchTask").TaskSettingsFile))
     End Sub

@@ -1,9 +1,9 @@
 ' Written: the four pages that the publish wizard's navigators create and that no file declares (App\ExportTasks
-' ExportTaskView.CreateFormView and Ca5pW.vb's WebCopyTaskView/BulkWebTaskView). No page of the first commit stands at
+' ExportTaskView.CreateFormView and WebCopyAndBulkTaskViews.vb's WebCopyTaskView/BulkWebTaskView). No page of the first commit stands at
 ' their steps under another name (ExportWizard\CredentialsPage, which no navigator creates, edits the source and the
-' destination sign-in at once, so it is not the site step Hrmy4Z alone; App\Export\Ui SiteCredentialPage and
+' destination sign-in at once, so it is not the site step WebCopySitePage alone; App\Export\Ui SiteCredentialPage and
 ' DestinationSitePage hand their sites to a ReferenceSelection.ExportWizardContext, which these navigators are not: they
-' are IExportTaskHost; Csh83Z is the batch file step, whose twin Wizards\Views\BatchFileView is a FormView read through
+' are IExportTaskHost; BatchFileStepPage is the batch file step, whose twin Wizards\Views\BatchFileView is a FormView read through
 ' ITaskContext). The navigators ask only the constructor of
 ' them (ViewName, SetDirty and the button flags come from usynL.WizardPageBase); their controls are in no file.
 Imports Pelvera.XPlica.Exporting.Model
@@ -36,8 +36,8 @@ Namespace ExportWizard
 
     End Class
 
-    ''' <summary>The second page of the web copy and bulk navigators (Ca5pW.vb).</summary>
-    Public Class Hrmy4Z
+    ''' <summary>The second page of the web copy and bulk navigators (WebCopyAndBulkTaskViews.vb).</summary>
+    Public Class WebCopySitePage
         Inherits usynL.WizardPageBase
 
         Private ReadOnly m_taskSettings As TaskSettings
@@ -49,8 +49,8 @@ Namespace ExportWizard
 
     End Class
 
-    ''' <summary>The third page of the web copy and bulk navigators (Ca5pW.vb).</summary>
-    Public Class Csh83Z
+    ''' <summary>The third page of the web copy and bulk navigators (WebCopyAndBulkTaskViews.vb).</summary>
+    Public Class BatchFileStepPage
         Inherits usynL.WizardPageBase
 
         Private ReadOnly m_taskSettings As TaskSettings

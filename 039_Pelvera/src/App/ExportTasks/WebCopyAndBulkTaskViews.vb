@@ -139,11 +139,11 @@ Namespace App.ExportTasks
 
                 Case Strings2.hbn()
 
-                    view = New Hrmy4Z(viewName, Me.m_taskSettings)
+                    view = New WebCopySitePage(viewName, Me.m_taskSettings)
 
                 Case Strings2.hbm()
 
-                    view = New Csh83Z(viewName, Me.m_taskSettings)
+                    view = New BatchFileStepPage(viewName, Me.m_taskSettings)
 
                 Case Strings2.gwm()
 
@@ -489,7 +489,7 @@ Namespace App.ExportTasks
 
                 Case Strings2.hbn()
 
-                    view = New Hrmy4Z(viewName, Me.m_taskSettings)
+                    view = New WebCopySitePage(viewName, Me.m_taskSettings)
 
                 Case Strings2.hbg()
 
@@ -501,7 +501,7 @@ Namespace App.ExportTasks
 
                 Case Strings2.hbo()
 
-                    view = New Csh83Z(viewName, Me.m_taskSettings)
+                    view = New BatchFileStepPage(viewName, Me.m_taskSettings)
 
                 Case Strings2.hbl()
 
