@@ -7,7 +7,7 @@
 '   ReportData pages ask for (GetWizard: GetContext, SetDirty; the source file's import, GetImportManager);
 ' - ContextPage / OptionsPage = the navigators' SettingsPage / ConfirmPage on the context's task; HeaderPage, PreviewPage,
 '   TitlePage, SummaryPage, GridPage = IntroPage, DescriptionPage, DescriptionForm, DescriptionDialog, MoveFilesPage
-'   (project aliases, 027 App.vbproj "v27a");
+'   (project aliases, 027 App.vbproj, the page sets' block);
 ' - MarkDirty(True) = the navigators' Dirty(True) (the page loads its values again when next shown; 017
 '   Added/For027.WizardPageDirty.vb);
 ' - DocumentWithMacro.GetVersion = the task's type (the twins hand the task page GetTaskType where the sets hand it
