@@ -1,7 +1,7 @@
 ' What the other-version check-in options panel (App/Scheduling/CheckInOptionsPanel; the same panel as App/Credentials/
 ' DocumentStatusPanel on another model) calls under hashed names and no file holds, joined to 010's task model member for
 ' member as its built twin (Wizard/Pages/DocumentStatusPage) reads the same options:
-' - xgHCx = the task's file options (010's FileOptions; FileOptionsAccessor: wDma / __nfe6220c41a8b9192a20b3e31 = DocumentStatus read /
+' - GetFileOptions = the task's file options (010's FileOptions; FileOptionsAccessor: GetDocumentStatus / __nfe6220c41a8b9192a20b3e31 = DocumentStatus read /
 '   written); App2.FileSettingsTypes = FileOptions (its nested option enums, which MappingWizard/ReportBuilder reads too);
 ' - the lock of the status choice (__nb1107989d6d49927846a8402) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
 '   and b1HBpZ().__n563a59666f82c071646c05a1 = the site account's user (the two macro fields the twin offers);
@@ -22,7 +22,7 @@ Namespace App.Scheduling
             _options = options
         End Sub
 
-        Public Function wDma() As Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions
+        Public Function GetDocumentStatus() As Pelvera.Dockit.Importing.Model.FileOptions.DocumentStatusOptions
             Return _options.DocumentStatus
         End Function
 
@@ -43,7 +43,7 @@ Namespace App2
     Partial Public Class TaskSettings2
         Implements Contracts.ITaskNameSource
 
-        Public Function xgHCx() As App.Scheduling.FileOptionsAccessor
+        Public Function GetFileOptions() As App.Scheduling.FileOptionsAccessor
             Return New App.Scheduling.FileOptionsAccessor(FileOptions)
         End Function
 

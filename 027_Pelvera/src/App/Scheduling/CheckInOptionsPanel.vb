@@ -17,11 +17,11 @@ Friend Class CheckInOptionsPanel
         MyBase.UpdateView()
         Try
             Contracts.GridHelper.bFim7Z(Me.Handle)
-            fileSettings = taskSettings.xgHCx()
+            fileSettings = taskSettings.GetFileOptions()
 
             ' Any other stored status changes nothing, so check-in, checked by default in the
             ' designer, stays selected.
-            Select Case fileSettings.wDma()
+            Select Case fileSettings.GetDocumentStatus()
                 Case App2.FileSettingsTypes.DocumentStatusOptions.CheckOut
                     CheckOutDocumentOption.Checked = True
                 Case App2.FileSettingsTypes.DocumentStatusOptions.CheckIn
