@@ -70,12 +70,12 @@ Namespace ApplicationHost
         End Function
 
         ''' <summary>The users and groups of a share with their permission.</summary>
-        Public Function iXkUN(ByVal folder As String, ByVal share As String, ByVal credential As NetworkCredential, ByRef output As String) As Dictionary(Of String, String)
+        Public Function ReadSharePermissions(ByVal folder As String, ByVal share As String, ByVal credential As NetworkCredential, ByRef output As String) As Dictionary(Of String, String)
             Return GetSharePermissions(folder, share, credential, output)
         End Function
 
         ''' <summary>The effective rights of an identity (its SID string, as the access rules name it) on a path.</summary>
-        Public Function eUQiOZ(ByVal path As String, ByVal domain As String, ByVal identity As String) As System.Security.AccessControl.FileSystemRights
+        Public Function ReadEffectiveRights(ByVal path As String, ByVal domain As String, ByVal identity As String) As System.Security.AccessControl.FileSystemRights
             Return GetEffectiveRights(identity, path, True)
         End Function
     End Class

@@ -6,7 +6,7 @@
 '   local selection added to the task's items with the remote node's address as destination, as ImportForm adds its
 '   selection), the task's site under the names it reads (provider, URL);
 ' - ActivityExport.aa: an item's permission (five levels, gkb none … gkf, and whether it inherits its parent's), the
-'   chosen level and inherit values back (gki, x6TvW).
+'   chosen level and inherit values back (gki, InheritValue).
 Imports System.Runtime.CompilerServices
 Imports System.Windows.Forms
 Imports App.Wizard
@@ -220,7 +220,7 @@ Namespace ActivityExport
         End Property
 
         ''' <summary>The inherit value: cyp when the item inherits its parent's permissions, else empty.</summary>
-        Public ReadOnly Property x6TvW As String
+        Public ReadOnly Property InheritValue As String
             Get
                 Return If(gkh.Checked, Strings2.cyp(), String.Empty)
             End Get

@@ -52,7 +52,7 @@ Namespace ConnectionTypes
         End Function
 
         ''' <summary>The CSOM context of the connected web.</summary>
-        Public Function JB5E2() As SiteContext
+        Public Function GetSiteContext() As SiteContext
             Return New SiteContext(_connectedUrl, Credentials)
         End Function
     End Class
@@ -75,7 +75,7 @@ Namespace ConnectionTypes
         End Function
 
         ''' <summary>The connection the web was reached through.</summary>
-        Public Function kyLbyZ() As ClientConnection
+        Public Function GetConnection() As ClientConnection
             Return _connection
         End Function
 
@@ -158,7 +158,7 @@ Namespace ApplicationHost
     Partial Public Class AclReader
 
         ''' <summary>The CSOM context of a site for a credential.</summary>
-        Public Function JB5E2(ByVal url As String, ByVal credential As ICredentials) As ConnectionTypes.SiteContext
+        Public Function GetSiteContext(ByVal url As String, ByVal credential As ICredentials) As ConnectionTypes.SiteContext
             Return New ConnectionTypes.SiteContext(url, credential)
         End Function
 
@@ -339,7 +339,7 @@ Namespace SourceModels
             If _webUrl.EndsWith("/Lists", StringComparison.OrdinalIgnoreCase) Then _webUrl = _webUrl.Substring(0, _webUrl.Length - "/Lists".Length)
         End Sub
 
-        Public Function o5Ii9() As String
+        Public Function GetWebUrl() As String
             Return _webUrl
         End Function
 

@@ -1561,7 +1561,7 @@ Public Class FileBrowserForm
                         String.Equals(CStr(row.Cells(Strings2.cym).Value), Strings2.cyo, _
                                       System.StringComparison.InvariantCultureIgnoreCase) Then
                         row.Cells(Strings2.cym).Value = permissionDialog.gki
-                        row.Cells(Strings2.cyn).Value = permissionDialog.x6TvW
+                        row.Cells(Strings2.cyn).Value = permissionDialog.InheritValue
 
 
                     End If

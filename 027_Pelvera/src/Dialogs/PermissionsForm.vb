@@ -198,7 +198,7 @@ Public Class PermissionsForm
                     If SPOProcessInfo = Strings2.dno() Then
                         SPOFolderName = spobjectinfo.__n3ade963cfeb01a2079936e1c().JVNoH()
                     Else
-                        SPOFolderName = spobjectinfo.__n37dc7b5b11110b0ea2442205().o5Ii9()
+                        SPOFolderName = spobjectinfo.__n37dc7b5b11110b0ea2442205().GetWebUrl()
                         SPOFolderPath = spobjectinfo.__n37dc7b5b11110b0ea2442205().RbGxkZ()
                     End If
                     ' Folder and library requests read report rows and fan out per row. List and
@@ -297,7 +297,7 @@ Public Class PermissionsForm
                                 listItem = _StatusStrip.__nf0aee4889e3db025d72c081c(TaskListRow(Strings2.cxh()).ToString(), "")
                                 ' Rows that do not resolve to an item are skipped.
                                 If listItem IsNot Nothing Then
-                                    Dim listContext As SiteContext = _AclReader.JB5E2(listItem.__n35486bd99d56c30be7b46863(), _SiteCredential)
+                                    Dim listContext As SiteContext = _AclReader.GetSiteContext(listItem.__n35486bd99d56c30be7b46863(), _SiteCredential)
                                     If _AssignListPermission Then
                                         ' This routes the list context back into this handler's
                                         ' dnc case (site permissions) or dnd case (extra
@@ -579,7 +579,7 @@ Public Class PermissionsForm
                 Next
                 If loginfo Then
                     Dim RoleText As String = String.Empty
-                    For Each SPOUsername As String In _AclReader.iXkUN(successInfo, ErrorText, _SiteNetworkCredential, RoleText).Keys
+                    For Each SPOUsername As String In _AclReader.ReadSharePermissions(successInfo, ErrorText, _SiteNetworkCredential, RoleText).Keys
                         If Not _Users.Contains(SPOUsername) Then
                             _Users.Add(SPOUsername)
                         End If
@@ -596,7 +596,7 @@ Public Class PermissionsForm
             Else
                 If loginfo Then
                     Dim group As String = String.Empty
-                    For Each SPOUsername As String In _AclReader.iXkUN(successInfo, ErrorText, _SiteNetworkCredential, group).Keys
+                    For Each SPOUsername As String In _AclReader.ReadSharePermissions(successInfo, ErrorText, _SiteNetworkCredential, group).Keys
                         If Not _Users.Contains(SPOUsername) Then
                             _Users.Add(SPOUsername)
                         End If
@@ -615,7 +615,7 @@ Public Class PermissionsForm
         For Each folderUser As FileSystemAccessRule In _AclReader.__nc1c4b7f7b342dc42cb45d03a(_folderPath)
             ' FileSystemRights formats as a comma-separated flag list, such as "ReadAndExecute,
             ' Synchronize". _Roles therefore holds distinct combinations, not single rights.
-            folderrights = _AclReader.eUQiOZ(_folderPath, "", folderUser.IdentityReference.Value.ToString)
+            folderrights = _AclReader.ReadEffectiveRights(_folderPath, "", folderUser.IdentityReference.Value.ToString)
             If Not _Roles.Contains(folderrights.ToString()) Then
                 _Roles.Add(folderrights.ToString())
             End If

@@ -278,7 +278,7 @@ Public Class ShareSelectionForm
                 ' Otherwise mode 1 yields NTFS owners alone.
                 If issucess Then
                     Dim shareUsername As String = String.Empty
-                    For Each usern As String In permissionReader.iXkUN(itemUsername, realsharepath, Me.credential, shareUsername).Keys
+                    For Each usern As String In permissionReader.ReadSharePermissions(itemUsername, realsharepath, Me.credential, shareUsername).Keys
                         If Not Me.Shares.Contains(usern) Then
                             Me.Shares.Add(usern)
                         End If
@@ -295,7 +295,7 @@ Public Class ShareSelectionForm
             Else
                 If issucess Then
                     Dim shareUsername As String = String.Empty
-                    For Each usern As String In permissionReader.iXkUN(itemUsername, realsharepath, Me.credential, shareUsername).Keys
+                    For Each usern As String In permissionReader.ReadSharePermissions(itemUsername, realsharepath, Me.credential, shareUsername).Keys
                         If Not Me.Shares.Contains(usern) Then
                             Me.Shares.Add(usern)
                         End If
@@ -314,7 +314,7 @@ Public Class ShareSelectionForm
             ' Rights are collected as FileSystemRights.ToString flag names and deduplicated across
             ' all identities. Permissions therefore records which rights occur, not who holds
             ' them.
-            Dim accessright As System.Security.AccessControl.FileSystemRights = permissionReader.eUQiOZ(localpath, "", rule.IdentityReference.Value.ToString)
+            Dim accessright As System.Security.AccessControl.FileSystemRights = permissionReader.ReadEffectiveRights(localpath, "", rule.IdentityReference.Value.ToString)
             If Not Me.permissionList.Contains(accessright.ToString) Then
                 Me.permissionList.Add(accessright.ToString)
             End If
