@@ -8,9 +8,9 @@
 '   kept in the profile store) = SaveCredentials; the page's half that sets settings (UpdateView) is in no file:
 '   written here, with the profile list and the site's values shown;
 ' - __ndb357d044f04aac42e76b9f8() = GetWizard(); the base's __n7bd23336528e190ce2b46b27 = SetDirty (as
-'   App/Scheduling/CheckInOptionsPanel's); mT6SnZ = the validation mark cleared; IS4YAZ = the chosen account's
+'   App/Scheduling/CheckInOptionsPanel's); ClearValidationMark = the validation mark cleared; ChosenCredentials = the chosen account's
 '   credentials (the default account's, or the profile's name and password), handed to the form as the twin hands
-'   TaskWizardForm.Credential (App.Wizard.WizardForm.kty92Z = TaskWizardForm's Credential); iWyZo = the last connection
+'   TaskWizardForm.Credential (App.Wizard.WizardForm.ChosenCredential = TaskWizardForm's Credential); LastConnectionMessage = the last connection
 '   run's message (its error, else its warning);
 ' - ProfileStore: __n64860a891997523dc3945f89 = ContainsUser, __n0b651af0cda3c043356d4578 = UpdatePassword, qnUIxZ =
 '   AddUser, __n9326507cb5b36068b7c4efee = GetUserNames (016's profile store);
@@ -67,7 +67,7 @@ Namespace App.Wizard
 
     ''' <summary>The wizard form a page hands the chosen account's credentials to.</summary>
     Public Interface WizardForm
-        Property kty92Z As Net.ICredentials
+        Property ChosenCredential As Net.ICredentials
     End Interface
 
 End Namespace
@@ -77,7 +77,7 @@ Namespace TaskWizard
     Partial Friend Class TaskWizardForm
         Implements Global.App.Wizard.WizardForm
 
-        Private Property kty92Z As Net.ICredentials Implements Global.App.Wizard.WizardForm.kty92Z
+        Private Property ChosenCredential As Net.ICredentials Implements Global.App.Wizard.WizardForm.ChosenCredential
             Get
                 Return Credential
             End Get
@@ -142,7 +142,7 @@ Namespace App.Credentials
         End Sub
 
         <Extension()>
-        Friend Sub xiDsF(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal useDefault As Boolean)
+        Friend Sub SetUseDefaultAccount(ByVal site As Pelvera.Dockit.Importing.Model.SiteDetails, ByVal useDefault As Boolean)
             site.UseCurrentlyLoggedOnUser = useDefault
         End Sub
 
@@ -178,12 +178,12 @@ Namespace App.Credentials
         End Function
 
         ''' <summary>Clears the page's validation mark (a changed choice is checked again).</summary>
-        Private Sub mT6SnZ()
+        Private Sub ClearValidationMark()
             ClearValidationError()
         End Sub
 
         ''' <summary>The chosen account's credentials: the default account's, or the profile's name and password.</summary>
-        Private ReadOnly Property IS4YAZ As Net.ICredentials
+        Private ReadOnly Property ChosenCredentials As Net.ICredentials
             Get
                 If useDefaultRadioButton.Checked Then Return Net.CredentialCache.DefaultCredentials
                 Return New Net.NetworkCredential(Trim(ProfileComboBox.Text), passwordTextBox.Text)
@@ -191,7 +191,7 @@ Namespace App.Credentials
         End Property
 
         ''' <summary>The last connection run's message: its error, else its warning.</summary>
-        Private ReadOnly Property iWyZo As String
+        Private ReadOnly Property LastConnectionMessage As String
             Get
                 If errorMessage <> String.Empty Then Return errorMessage
                 Return warningMessage

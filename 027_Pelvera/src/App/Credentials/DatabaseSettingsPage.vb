@@ -12,7 +12,7 @@ Partial Friend Class DatabaseSettingsPage
     Private WithEvents connectionTask As BackgroundTask = New BackgroundTask(False, ProcessStartThreadUsage.IndicationLabel)
     Public ReadOnly Property StatusMessage() As String
         Get
-            Return Me.iWyZo
+            Return Me.LastConnectionMessage
         End Get
     End Property
     Public ReadOnly Property LastErrorMessage() As String
@@ -63,13 +63,13 @@ Partial Friend Class DatabaseSettingsPage
 
         If (useDefaultRadioButton.Checked = True) Then
 
-            settings.b1HBpZ().xiDsF(True)
+            settings.b1HBpZ().SetUseDefaultAccount(True)
             settings.b1HBpZ().__n719686ca45beaa95579293fc(String.Empty)
             settings.b1HBpZ().__na82d5fee241cf9494a939147(False)
 
         Else
 
-            settings.b1HBpZ().xiDsF(False)
+            settings.b1HBpZ().SetUseDefaultAccount(False)
             settings.b1HBpZ().__n719686ca45beaa95579293fc(Trim(ProfileComboBox.Text))
 
             Dim dbName As String = Trim(ProfileComboBox.Text)
@@ -115,7 +115,7 @@ Partial Friend Class DatabaseSettingsPage
         ' This is Nothing if no connection run has completed.
         CType(__ndb357d044f04aac42e76b9f8(), ActivityExport.ProjectSettings).Pending = connection
 
-        CType(Me.ParentForm, Global.App.Wizard.WizardForm).kty92Z = Me.IS4YAZ
+        CType(Me.ParentForm, Global.App.Wizard.WizardForm).ChosenCredential = Me.ChosenCredentials
 
         __ndb357d044f04aac42e76b9f8().SetDirty(Me)
 
@@ -132,7 +132,7 @@ Partial Friend Class DatabaseSettingsPage
 
 
         profilePanel.Enabled = useProfileRadioButton.Checked
-        mT6SnZ()
+        ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
         MyBase.__n7bd23336528e190ce2b46b27(True)
 
@@ -149,7 +149,7 @@ Partial Friend Class DatabaseSettingsPage
     End Sub
     Private Sub Settings_Changed(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        mT6SnZ()
+        ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
         MyBase.__n7bd23336528e190ce2b46b27(True)
 
@@ -158,7 +158,7 @@ Partial Friend Class DatabaseSettingsPage
 
     Private Sub PasswordTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles passwordTextBox.TextChanged
 
-        mT6SnZ()
+        ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
         MyBase.__n7bd23336528e190ce2b46b27(True)
 
@@ -171,7 +171,7 @@ Partial Friend Class DatabaseSettingsPage
 
     Private Sub LocationTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles locationTextBox.TextChanged
 
-        mT6SnZ()
+        ClearValidationMark()
         Me.locationTextBox.Tag = Nothing
         MyBase.__n7bd23336528e190ce2b46b27(True)
 
@@ -208,7 +208,7 @@ Partial Friend Class DatabaseSettingsPage
 
             End If
 
-            Me.connection = __ncc4788e0565f8959b622c539.DatabaseConnection.__nf0aee4889e3db025d72c081c(Me.importSource, Me.IS4YAZ)
+            Me.connection = __ncc4788e0565f8959b622c539.DatabaseConnection.__nf0aee4889e3db025d72c081c(Me.importSource, Me.ChosenCredentials)
 
             ' If this throws, connection still holds the new object.
             connection.__n68aed4600cc9c8d162cf71fc()
