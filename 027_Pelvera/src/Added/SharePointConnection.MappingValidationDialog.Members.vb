@@ -5,7 +5,7 @@
 '   its ColumnResize event is the grid's column width change;
 ' - its data source: the task's metadata file, the only item source of this version (the other version's data links
 '   also read a database or a file in the cloud): providerType "CSV" for a text file, "Excel" for a workbook;
-'   dlCSV = the file's folder and name; GetValidatedData / GetExcelValidator().Loadvalue read the whole file through
+'   FileLocation = the file's folder and name; GetValidatedData / GetExcelValidator().Loadvalue read the whole file through
 '   020's MetadataFileHelper (delimited reader, OpenXml for .xlsx); no database: dlDatabaseSettings names none;
 ' - its processor: ValidationResultStore(task) (the importer's runner, 010 TaskRunner; MoveFilesForm's members file): PathCreation = the
 '   runner's Evaluate (the formula against the item's row), ResultTable = its ErrorList (the steps: formula, value,
@@ -155,7 +155,7 @@ Namespace ImportModel
             End Get
         End Property
 
-        Public ReadOnly Property dlCSV As DataLinkLocation
+        Public ReadOnly Property FileLocation As DataLinkLocation
             Get
                 Return New DataLinkLocation(IO.Path.GetDirectoryName(MetadataFileName), IO.Path.GetFileName(MetadataFileName))
             End Get

@@ -71,8 +71,8 @@ Public Class MappingValidationDialog
                 dlsourceName = datalinkSourceSettings.dlDatabaseSettings.GetTableName
                 m_DataTable = datalinkSourceSettings.GetValidatedData(dlsource, dlsourceName)
             ElseIf DirectCast(datalinkSourceSettings, AppEnvironmentHost.ConfigurationSource).providerType = "CSV" Then
-                dlsource = datalinkSourceSettings.dlCSV.GetFilePath
-                dlsourceName = datalinkSourceSettings.dlCSV.GetFileName
+                dlsource = datalinkSourceSettings.FileLocation.GetFilePath
+                dlsourceName = datalinkSourceSettings.FileLocation.GetFileName
                 m_DataTable = datalinkSourceSettings.GetValidatedData(dlsource, dlsourceName)
             End If
 
