@@ -3,7 +3,7 @@
 ' account or a stored profile with its password) calls under hashed names and no file holds, joined to what the twin
 ' reads and writes at the same places. Hashed names are kept as written (nothing decoded).
 ' - settings (ActivityExport.ProjectSettings: the page set, which holds the opened connection as MainTaskPage holds the
-'   opened web) and its b1HBpZ() = the site of the set's task (010 SiteDetails), whose four setters are the twin's
+'   opened web) and its GetSite() = the site of the set's task (010 SiteDetails), whose four setters are the twin's
 '   writes: location = URL, default account = UseCurrentlyLoggedOnUser, profile = DomainUserName, protected (password
 '   kept in the profile store) = SaveCredentials; the page's half that sets settings (UpdateView) is in no file:
 '   written here, with the profile list and the site's values shown;
@@ -132,7 +132,7 @@ Namespace App.Credentials
 
         ''' <summary>The site of the page set's task.</summary>
         <Extension()>
-        Friend Function b1HBpZ(ByVal settings As ActivityExport.ProjectSettings) As Pelvera.Dockit.Importing.Model.SiteDetails
+        Friend Function GetSite(ByVal settings As ActivityExport.ProjectSettings) As Pelvera.Dockit.Importing.Model.SiteDetails
             Return DirectCast(settings, SourceModels.WizardHost).GetContext().Task.Site
         End Function
 
@@ -165,7 +165,7 @@ Namespace App.Credentials
             MyBase.UpdateView()
             settings = CType(__ndb357d044f04aac42e76b9f8(), ActivityExport.ProjectSettings)
             LoadProfiles()
-            Dim site As Pelvera.Dockit.Importing.Model.SiteDetails = settings.b1HBpZ()
+            Dim site As Pelvera.Dockit.Importing.Model.SiteDetails = settings.GetSite()
             useDefaultRadioButton.Checked = site.UseCurrentlyLoggedOnUser
             useProfileRadioButton.Checked = Not site.UseCurrentlyLoggedOnUser
             SelectItem(ProfileComboBox, site.DomainUserName)

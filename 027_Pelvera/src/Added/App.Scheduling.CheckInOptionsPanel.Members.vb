@@ -4,7 +4,7 @@
 ' - GetFileOptions = the task's file options (010's FileOptions; FileOptionsAccessor: GetDocumentStatus / __nfe6220c41a8b9192a20b3e31 = DocumentStatus read /
 '   written); App2.FileSettingsTypes = FileOptions (its nested option enums, which MappingWizard/ReportBuilder reads too);
 ' - the lock of the status choice (__nb1107989d6d49927846a8402) = IsTaskReimport; ITaskSettings.PF7lmZ = the task's name
-'   and b1HBpZ().__n563a59666f82c071646c05a1 = the site account's user (the two macro fields the twin offers);
+'   and GetSite().__n563a59666f82c071646c05a1 = the site account's user (the two macro fields the twin offers);
 ' - the panel's own __n7bd23336528e190ce2b46b27 = IsDirty.
 Namespace App.Scheduling
 
@@ -55,7 +55,7 @@ Namespace App2
             Return TaskName
         End Function
 
-        Public Function b1HBpZ() As SiteAccount
+        Public Function GetSite() As SiteAccount
             Return New SiteAccount(Me)
         End Function
     End Class

@@ -290,7 +290,7 @@ Namespace SourceModels
         End Function
 
         ''' <summary>The task's site.</summary>
-        Public Function b1HBpZ() As Pelvera.Dockit.Importing.Model.SiteDetails
+        Public Function GetSite() As Pelvera.Dockit.Importing.Model.SiteDetails
             Return Task.Site
         End Function
 

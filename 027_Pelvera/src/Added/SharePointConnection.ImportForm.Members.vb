@@ -210,7 +210,7 @@ Namespace SharePointConnection
         End Sub
 
         <Extension()>
-        Public Function b1HBpZ(ByVal task As ImportModel.ContentSource) As Pelvera.Dockit.Importing.Model.SiteDetails
+        Public Function GetSite(ByVal task As ImportModel.ContentSource) As Pelvera.Dockit.Importing.Model.SiteDetails
             Return task.Site
         End Function
 

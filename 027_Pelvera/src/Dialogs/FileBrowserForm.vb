@@ -988,11 +988,11 @@ Public Class FileBrowserForm
         ' Any failure here is only logged, leaving the remote tree unloaded.
         Try
             Dim connection As ConnectionTypes.ClientConnection = New ConnectionTypes.ClientConnection( _
-                    shareDirectory.hSw5eZ, ActivityExport.bs.ble, dataService.b1HBpZ.__ne90779729c086af126f91273, Nothing)
+                    shareDirectory.hSw5eZ, ActivityExport.bs.ble, dataService.GetSite.__ne90779729c086af126f91273, Nothing)
 
 
             RemoteTree.MqhWXZ(connection)
-            RemoteTree.GC2DiZ(dataService.b1HBpZ.__n9ebc962ef89a3d498e5b5697.Trim)
+            RemoteTree.GC2DiZ(dataService.GetSite.__n9ebc962ef89a3d498e5b5697.Trim)
             RemoteTree.JCBgP()
             RemoteTree.Select()
             ExpandRemoteRoot(RemoteTree)

@@ -59,18 +59,18 @@ Partial Friend Class DatabaseSettingsPage
         MyBase.Update()
         ' This runs for both choices. Every change handler clears this Tag, so a changed choice
         ' passes Nothing until the Tag is set again.
-        settings.b1HBpZ().__n05a32c7c0e3001047d17dadf(CStr(Me.locationTextBox.Tag))
+        settings.GetSite().__n05a32c7c0e3001047d17dadf(CStr(Me.locationTextBox.Tag))
 
         If (useDefaultRadioButton.Checked = True) Then
 
-            settings.b1HBpZ().SetUseDefaultAccount(True)
-            settings.b1HBpZ().__n719686ca45beaa95579293fc(String.Empty)
-            settings.b1HBpZ().__na82d5fee241cf9494a939147(False)
+            settings.GetSite().SetUseDefaultAccount(True)
+            settings.GetSite().__n719686ca45beaa95579293fc(String.Empty)
+            settings.GetSite().__na82d5fee241cf9494a939147(False)
 
         Else
 
-            settings.b1HBpZ().SetUseDefaultAccount(False)
-            settings.b1HBpZ().__n719686ca45beaa95579293fc(Trim(ProfileComboBox.Text))
+            settings.GetSite().SetUseDefaultAccount(False)
+            settings.GetSite().__n719686ca45beaa95579293fc(Trim(ProfileComboBox.Text))
 
             Dim dbName As String = Trim(ProfileComboBox.Text)
 
@@ -78,7 +78,7 @@ Partial Friend Class DatabaseSettingsPage
 
             If (ProtectCheckBox.Checked = True) Then
 
-                settings.b1HBpZ().__na82d5fee241cf9494a939147(True)
+                settings.GetSite().__na82d5fee241cf9494a939147(True)
 
                 If ApplicationHost.ProfileStore.__n64860a891997523dc3945f89(dbName) = True Then
 
@@ -104,7 +104,7 @@ Partial Friend Class DatabaseSettingsPage
 
             Else
 
-                settings.b1HBpZ().__na82d5fee241cf9494a939147(False)
+                settings.GetSite().__na82d5fee241cf9494a939147(False)
 
             End If
 
