@@ -42,7 +42,7 @@ Namespace ActivityLogExport
                         spContext.BWhso().ReadXml(librarySettingsDocumentFilePath)
                     End If
                     If System.IO.File.Exists(projectSettingsFilePath) Then
-                        spContext.hicQpZ().ReadXml(projectSettingsFilePath)
+                        spContext.ProjectSettingsData().ReadXml(projectSettingsFilePath)
                     End If
 
                 Catch ex As System.Exception
@@ -249,12 +249,12 @@ Namespace ActivityLogExport
                         Next
                     End If
 
-                    If spContext.hicQpZ() IsNot Nothing Then
+                    If spContext.ProjectSettingsData() IsNot Nothing Then
                         Try
                             ' DataSet.Tables(name) returns Nothing for an unknown name. The
                             ' heading row below is then still written, and the
                             ' NullReferenceException from the Rows access is caught and logged.
-                            Dim resultsTable As DataTable = spContext.hicQpZ().Tables(Strings2.hiw())
+                            Dim resultsTable As DataTable = spContext.ProjectSettingsData().Tables(Strings2.hiw())
                             activityLogWriter.AddRow(New Object() {Strings2.hix(), "", "", ""}, True, False, False)
 
                             If resultsTable.Rows.Count > 0 Then

@@ -480,7 +480,7 @@ Namespace ActivityLogExport
         End Function
 
         ''' <summary>The task's project settings (the source site page reads its tables).</summary>
-        Public Function hicQpZ() As DataSet
+        Public Function ProjectSettingsData() As DataSet
             Return _projectSettings
         End Function
 
