@@ -159,7 +159,7 @@ Namespace ReferenceSelection
         Private SWwCbZ As RemoteListResultWithFields
 
         ''' <summary>Go loads the fields of a well-formed web address only (the list's own check follows in the load).</summary>
-        Private Function lbGBvZ() As Boolean
+        Private Function IsUrlWellFormed() As Boolean
             Return Uri.IsWellFormedUriString(Me.UrlTextBox.Text.Trim(), UriKind.Absolute)
         End Function
 

@@ -110,7 +110,7 @@ Partial Public Class ReferenceSettingsDialog
             ' TextChanged clears it. Go therefore reloads only when the text differs from that
             ' value.
             If Me.UrlTextBox.Tag <> Me.UrlTextBox.Text Then
-                If Me.lbGBvZ() Then
+                If Me.IsUrlWellFormed() Then
                     ' The command name passed here must match the one Notifier_BusyState checks,
                     ' or the load never runs.
                     Me.Notifier.__n8ac99317c1eaf9a81127e756(Me, ResourceStrings.cyn(), Nothing)
