@@ -55,7 +55,7 @@ Namespace AppHost
         End Function
 
         ''' <summary>Whether the task runs as soon as the wizard is finished.</summary>
-        Public Shared Sub eUOHfZ(ByVal runNow As Boolean)
+        Public Shared Sub SetRunNow(ByVal runNow As Boolean)
             TaskManagerBase.RunTaskNow = runNow
         End Sub
 

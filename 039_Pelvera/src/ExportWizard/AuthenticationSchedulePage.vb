@@ -215,7 +215,7 @@ Namespace ExportWizard
             ' Credentials and schedule are written only when the page is dirty. ValidatePage
             ' always sets the flag, so a validated page always saves them.
             If Me.IsDirty Then
-                AppHost.AccountSettingsStore.eUOHfZ((Me.ManualRunRadio.Checked))
+                AppHost.AccountSettingsStore.SetRunNow((Me.ManualRunRadio.Checked))
                 SaveCredentials()
                 SaveSchedule()
 
