@@ -2,7 +2,7 @@
 ' UpdateTaskActivityViewer) names and no file of the first commit holds, joined to the built classes that do the same
 ' under other names:
 ' - its base AppHost.__nc3601d0239e189703d00cf4d = the viewers' base Pelvera.DMS.Controls.TaskActivityViewerBase, and
-'   NroIQZ.X04Xc = its page contract IActivityPageView (both renamed in the page); the base's members under the names
+'   SharedControls.X04Xc = its page contract IActivityPageView (both renamed in the page); the base's members under the names
 '   the page calls (its page list, the save and log-folder switches, the cancel flag and the host's progress window);
 ' - the page types: __neca58f4f5e79f521473f012b, FilterableGridSection and WebSection = 020's AdvancedActivityPageView,
 '   FilterableActivityPageView and ActivityPageBrowserView with their banner and footer texts in reach; (project imports)
@@ -11,7 +11,7 @@
 '   AddGridViewRowCallBack, InsertGridViewRowCallBack, ClearGridCallBack, a column add), SheetReader.PNbtMZ = 027's
 '   Contracts.ConnectionStringBuilder (an activity log's OLE DB connection string) and SourceType (the content type and
 '   column kinds of the library settings: 0 reused, 2 partly reused, as the built viewer reads them);
-' - ValueFormatter (project import) = 027's jDxyR.FilterQuoter, a row filter's quoted value;
+' - ValueFormatter (project import) = 027's TextUtilities.FilterQuoter, a row filter's quoted value;
 ' - c.LookupDialog: the built data file viewer DataFileViewerDialog (dtw = DataFilePageReader, dtx =
 '   PrepareRowCountByItself, sACVt = UpdateItemsMode, xphEZZ = IsUpdateMode, as the built viewer sets them);
 ' - ExportTaskViews.ay: the row writers' contract (the built viewer's private IActivityHandler, other member names), and

@@ -677,7 +677,7 @@ Public Class FileBrowserForm
                             addedCount += 1
 
                             ' Progress is added over total: the 3rd of 12 domains reports 25.
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbs & jDxyR.FilterQuoter.__n96f397fa6b31703baea07a75(domainName) & Strings2.csv, CInt((addedCount / domainCount) * 100))
+                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbs & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(domainName) & Strings2.csv, CInt((addedCount / domainCount) * 100))
 
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), domainNode)
                         End If
@@ -747,7 +747,7 @@ Public Class FileBrowserForm
                             serverNode.Nodes.Add(Nothing, Strings2.dbd, Strings2.cyy, Strings2.cyy)
 
                             addedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbn & jDxyR.FilterQuoter.__n96f397fa6b31703baea07a75(serverName) & Strings2.csv, CInt((addedCount / serverCount) * 100))
+                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbn & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(serverName) & Strings2.csv, CInt((addedCount / serverCount) * 100))
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), serverNode)
                         End If
                         If Not IsNothing(targetList) Then
@@ -814,7 +814,7 @@ Public Class FileBrowserForm
 
 
                             addedCount += 1
-                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbh & jDxyR.FilterQuoter.__n96f397fa6b31703baea07a75(shareName) & Strings2.csv, CInt((addedCount / shareCount) * 100))
+                            taskRunner.__na8681e1addc28b345904a4d2(Strings2.dbh & TextUtilities.FilterQuoter.__n96f397fa6b31703baea07a75(shareName) & Strings2.csv, CInt((addedCount / shareCount) * 100))
                             LocalTree.Invoke(New AddNodeDelegate(AddressOf parentNode.Nodes.Add), shareNode)
                         End If
                         If Not IsNothing(targetList) Then
@@ -988,11 +988,11 @@ Public Class FileBrowserForm
         ' Any failure here is only logged, leaving the remote tree unloaded.
         Try
             Dim connection As ConnectionTypes.ClientConnection = New ConnectionTypes.ClientConnection( _
-                    shareDirectory.hSw5eZ, ActivityExport.bs.ble, dataService.b1HBpZ.__ne90779729c086af126f91273, Nothing)
+                    shareDirectory.hSw5eZ, ActivityExport.bs.ble, dataService.GetSite.__ne90779729c086af126f91273, Nothing)
 
 
             RemoteTree.MqhWXZ(connection)
-            RemoteTree.GC2DiZ(dataService.b1HBpZ.__n9ebc962ef89a3d498e5b5697.Trim)
+            RemoteTree.GC2DiZ(dataService.GetSite.__n9ebc962ef89a3d498e5b5697.Trim)
             RemoteTree.JCBgP()
             RemoteTree.Select()
             ExpandRemoteRoot(RemoteTree)
@@ -1561,7 +1561,7 @@ Public Class FileBrowserForm
                         String.Equals(CStr(row.Cells(Strings2.cym).Value), Strings2.cyo, _
                                       System.StringComparison.InvariantCultureIgnoreCase) Then
                         row.Cells(Strings2.cym).Value = permissionDialog.gki
-                        row.Cells(Strings2.cyn).Value = permissionDialog.x6TvW
+                        row.Cells(Strings2.cyn).Value = permissionDialog.InheritValue
 
 
                     End If

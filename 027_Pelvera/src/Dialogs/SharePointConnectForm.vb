@@ -124,7 +124,7 @@ Public Class SharePointConnectForm
                 MessageBox.Show(Strings2.dov(), Strings2.dow(), Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
             Else
                 aby = New ConnectionTypes.ClientConnection(spCredentials, ActivityExport.bs.ble(), StsProvider.None, Nothing)
-                Dim clientContext As ConnectionTypes.SiteContext = aby.__nf0aee4889e3db025d72c081c(SiteUrlBox.Text.Trim(), String.Empty).kyLbyZ().JB5E2()
+                Dim clientContext As ConnectionTypes.SiteContext = aby.__nf0aee4889e3db025d72c081c(SiteUrlBox.Text.Trim(), String.Empty).GetConnection().GetSiteContext()
                 ' The chosen credentials are set on the context as well as on the connection.
                 clientContext.Credentials = spCredentials
                 If isMigrationActivity Then
@@ -159,7 +159,7 @@ Public Class SharePointConnectForm
         Dim errorDescription As String = String.Empty
         Try
 
-            Dim GetListItemResults As Dictionary(Of String, Integer) = DdmfP.__na9f1ad0e20beaf42fa4d0e87(clientContext, errorDescription)
+            Dim GetListItemResults As Dictionary(Of String, Integer) = SiteContentReader.__na9f1ad0e20beaf42fa4d0e87(clientContext, errorDescription)
 
             If String.IsNullOrEmpty(errorDescription) Then
 
@@ -216,7 +216,7 @@ Public Class SharePointConnectForm
         Dim errorDescription As String = String.Empty
         Try
 
-            Dim getfolderResultsummary As Dictionary(Of String, Integer) = DdmfP.__n59a020b73c32bad37074e848(clientContext, errorDescription)
+            Dim getfolderResultsummary As Dictionary(Of String, Integer) = SiteContentReader.__n59a020b73c32bad37074e848(clientContext, errorDescription)
             If String.IsNullOrEmpty(errorDescription) Then
 
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK

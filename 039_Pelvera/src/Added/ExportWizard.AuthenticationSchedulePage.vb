@@ -22,7 +22,7 @@ Namespace ScheduleDialogs
         End Sub
     End Class
 
-    Public Class SsmaA
+    Public Class ScheduleAdvancedDialog
         Inherits Pelvera.Windows.Application.Schedule.ScheduleAdvancedOptionsDialog
 
         Public Sub New(ByVal settings As Pelvera.Windows.Application.Schedule.IScheduleAdvancedOptions)
@@ -55,7 +55,7 @@ Namespace AppHost
         End Function
 
         ''' <summary>Whether the task runs as soon as the wizard is finished.</summary>
-        Public Shared Sub eUOHfZ(ByVal runNow As Boolean)
+        Public Shared Sub SetRunNow(ByVal runNow As Boolean)
             TaskManagerBase.RunTaskNow = runNow
         End Sub
 

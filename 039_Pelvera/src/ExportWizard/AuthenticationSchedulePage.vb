@@ -215,7 +215,7 @@ Namespace ExportWizard
             ' Credentials and schedule are written only when the page is dirty. ValidatePage
             ' always sets the flag, so a validated page always saves them.
             If Me.IsDirty Then
-                AppHost.AccountSettingsStore.eUOHfZ((Me.ManualRunRadio.Checked))
+                AppHost.AccountSettingsStore.SetRunNow((Me.ManualRunRadio.Checked))
                 SaveCredentials()
                 SaveSchedule()
 
@@ -583,7 +583,7 @@ Namespace ExportWizard
         End Sub
 
         Private Sub StartTimeSettingsButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles StartTimeSettingsButton.Click
-            Dim scheduleAdvancedSettings As New ScheduleDialogs.SsmaA(currentTask.ScheduleSettings)
+            Dim scheduleAdvancedSettings As New ScheduleDialogs.ScheduleAdvancedDialog(currentTask.ScheduleSettings)
             scheduleAdvancedSettings.DoDataExchange(True)
             If scheduleAdvancedSettings.ShowDialog(Me.FindForm) = System.Windows.Forms.DialogResult.OK Then
                 Me.Refresh()

@@ -5,7 +5,7 @@ Imports Pelvera.Windows.Application.Logging
 Namespace App.Scheduling
 Friend Class CheckInOptionsPanel
     Dim taskSettings As App2.TaskSettings2
-    Dim fileSettings As EzuPT
+    Dim fileSettings As FileOptionsAccessor
     Friend Sub New(ByVal settings As App2.TaskSettings2)
         taskSettings = settings
         ' This call is required by the designer.
@@ -17,11 +17,11 @@ Friend Class CheckInOptionsPanel
         MyBase.UpdateView()
         Try
             Contracts.GridHelper.bFim7Z(Me.Handle)
-            fileSettings = taskSettings.xgHCx()
+            fileSettings = taskSettings.GetFileOptions()
 
             ' Any other stored status changes nothing, so check-in, checked by default in the
             ' designer, stays selected.
-            Select Case fileSettings.wDma()
+            Select Case fileSettings.GetDocumentStatus()
                 Case App2.FileSettingsTypes.DocumentStatusOptions.CheckOut
                     CheckOutDocumentOption.Checked = True
                 Case App2.FileSettingsTypes.DocumentStatusOptions.CheckIn
@@ -71,8 +71,8 @@ Friend Class CheckInOptionsPanel
         Dim macroItems As Dictionary(Of String, String)
         Try
             macroItems = New Dictionary(Of String, String)
-            If Not String.IsNullOrEmpty(Me.taskSettings.b1HBpZ().__n563a59666f82c071646c05a1()) Then
-                macroItems.Add(TaskWizard.ResourceStrings.glu(), Me.taskSettings.b1HBpZ().__n563a59666f82c071646c05a1())
+            If Not String.IsNullOrEmpty(Me.taskSettings.GetSite().__n563a59666f82c071646c05a1()) Then
+                macroItems.Add(TaskWizard.ResourceStrings.glu(), Me.taskSettings.GetSite().__n563a59666f82c071646c05a1())
             Else
                 ' Falls back to My.User.Name when the task has no value for this field.
                 macroItems.Add(TaskWizard.ResourceStrings.glu(), My.User.Name)
