@@ -50,7 +50,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Me.useExternalBase = extendedResult
                 Me.managedPropertyIdVsNames = New Dictionary(Of String, String)
                 Me.searchCompleted = New AutoResetEvent(False)
-                ' SoapRequestManager.11/.12.vb read the same request, manager, signal and property
+                ' SoapRequestManager.SearchListItemCollector.QueryCompletion/.StandardResults.vb read the same request, manager, signal and property
                 ' table as EpQHT, adx, aei and aek.
                 Me.EpQHT = collectRequest
                 Me.adx = requestManager

@@ -13,17 +13,17 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
 #Region "Implementation of Collector"
 
-#If False Then ' repeat of the declaration in SoapRequestManager.2/.4
+#If False Then ' repeat of the declaration in SoapRequestManager.WebsAndAreas/.ViewsItemsAndFileVersions
         Private zv As HttpRequestManager
 #End If
 
-#If False Then ' repeat of the declaration in SoapRequestManager.2/.4
+#If False Then ' repeat of the declaration in SoapRequestManager.WebsAndAreas/.ViewsItemsAndFileVersions
         Private VCpRP As ListItemCollector
 #End If
 
         Private zw As ListItemCollector
 
-#If False Then ' repeat of the declaration in SoapRequestManager.2/.4
+#If False Then ' repeat of the declaration in SoapRequestManager.WebsAndAreas/.ViewsItemsAndFileVersions
         Private zx As Dictionary(Of Guid, ListItemCollector)
 #End If
 
