@@ -3,7 +3,7 @@
 '    tables; each member returns its own name, a placeholder).
 '  - CustomMetadataValuesDialog: its process names and progress texts (placeholders), and EnumerateFields, which fills
 '    the lookup values (item ID → shown value) of a lookup field from the list it looks up, asking the web's list
-'    service as 032's SPField does for a lookup value (SPField.3.vb: Lists.GetListItems with the lookup list's GUID).
+'    service as 032's SPField does for a lookup value (SPField.ValuesCachingAndUpdate.vb: Lists.GetListItems with the lookup list's GUID).
 Imports System.Xml
 
 Namespace Pelvera.Dockit.AllList.UIManagement

@@ -569,7 +569,7 @@ Namespace Pelvera.SharePoint.Remoting
 
             Friend Sub New(ByVal parentField As SPField)
                 m_parentField = parentField
-                ' SPField.7.vb reads the same field as SpecifiedField.
+                ' SPField.TaxonomyServiceConsumer.vb reads the same field as SpecifiedField.
                 SpecifiedField = parentField
                 ' Fields without a containing list use the parent web's request manager, and
                 ' taxonomyList stays Nothing.
