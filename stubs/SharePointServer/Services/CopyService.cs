@@ -1,6 +1,6 @@
 // Stand-in for SharePoint's /_vti_bin/Copy.asmx.
 // Called operations: CopyIntoItems (upload of a file with its field values, SoapRequestManager/ListCollector)
-// and GetItem (download of a file with its field values, SoapRequestManager.6 / ListMetadataOrganizer).
+// and GetItem (download of a file with its field values, SoapRequestManager.XmlResults / ListMetadataOrganizer).
 using System;
 using System.IO;
 using System.Linq;
