@@ -4,7 +4,6 @@ Imports System
 Imports System.Net
 Imports System.Web
 Imports Microsoft.SharePoint.Client
-Imports d
 
 #End Region
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Net
 Imports Microsoft.SharePoint.Client
 
-Namespace d
+Namespace Pelvera.SharePoint.Remoting.RequestManagement
 	''' <summary>
 	''' Performs one client request over HttpWebRequest. Response members are usable only after
 	''' Execute has succeeded.
