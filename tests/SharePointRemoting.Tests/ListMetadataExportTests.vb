@@ -5,7 +5,7 @@ Imports Pelvera.SharePoint.Remoting.UI.Utilities
 Imports Xunit
 
 ''' <summary>
-''' Job of d.ListMetadataOrganizer on a SharePoint 2010 site (CSOM path): a library's metadata export hands one row per
+''' Job of App.Export.ListMetadataOrganizer on a SharePoint 2010 site (CSOM path): a library's metadata export hands one row per
 ''' document, with the chosen columns, to FetchUrlHandler. ConnectToSite opens its connection behind the request-parity
 ''' check; the test begins behind it, with the state ConnectToSite leaves for a library address.
 ''' </summary>
@@ -25,8 +25,8 @@ Public Class ListMetadataExportTests
         Dim library As SPList = web.Lists(CsomSite.LibraryTitle)
         Dim rows As New List(Of KeyValuePair(Of String, Dictionary(Of SPField, String)))()
 
-        Dim organizer As New d.ListMetadataOrganizer(Nothing)
-        organizer.Settings = New d.az With {
+        Dim organizer As New App.Export.ListMetadataOrganizer(Nothing)
+        organizer.Settings = New App.Export.az With {
             .Credentials = New NetworkCredential(CsomSite.Login, CsomSite.Password, CsomSite.Domain),
             .ExportFieldCollection = New Dictionary(Of String, String) From {{"FileLeafRef", "Name"}},
             .FieldObjCollection = library.Fields,

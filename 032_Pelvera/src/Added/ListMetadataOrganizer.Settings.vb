@@ -1,4 +1,4 @@
-' What d\ListMetadataOrganizer.vb, App\Export\ExportRequest.vb and App\Caching\UrlValidator.vb use and no file
+' What App\Export\ListMetadataOrganizer.vb, App\Export\ExportRequest.vb and App\Caching\UrlValidator.vb use and no file
 ' holds, written from those files: the organizer's export settings (az) and their three option enums, its
 ' Invoke delegate (dc), and the hidden string tables' missing members (placeholders returning their own names).
 Imports System.Net
@@ -33,7 +33,7 @@ Namespace Pelvera.SharePoint.Remoting.UI.Utilities
 
 End Namespace
 
-Namespace d
+Namespace App.Export
 
     ''' <summary>The settings of one metadata export run by ListMetadataOrganizer.</summary>
     Friend Class az

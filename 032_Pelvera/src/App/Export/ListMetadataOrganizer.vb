@@ -9,7 +9,7 @@ Imports System.Net
 Imports Pelvera.SharePoint.Remoting.UI.Utilities
 Imports System.Web.Services.Protocols
 Imports System.Data
-Namespace d
+Namespace App.Export
 ''' <summary>
 ''' Drives one metadata export: it connects to the site, resolves the URL to a list or folder, then
 ''' queues item and folder collection requests. Each exported row is delivered through
