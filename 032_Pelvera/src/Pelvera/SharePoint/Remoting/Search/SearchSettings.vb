@@ -1,7 +1,7 @@
 Imports Microsoft.VisualBasic
 Imports Pelvera.SharePoint.Remoting.UI
 
-Namespace j
+Namespace Pelvera.SharePoint.Remoting.Search
 
     ''' <summary>
     ''' Options for one search query. Every field is public and has a working default, so a new
