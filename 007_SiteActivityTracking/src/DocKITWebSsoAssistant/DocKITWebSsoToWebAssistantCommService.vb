@@ -6,7 +6,7 @@ Imports Pelvera.DocKIT.UIManagement
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.Windows.Application.Logging
 
-Namespace v14Q3
+Namespace DocKITWebSsoAssistant
     <ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single)> _
     Partial Public Class DocKITWebSsoToWebAssistantCommService
         Implements DocKITWebSsoToWebAssistantCommGateway
