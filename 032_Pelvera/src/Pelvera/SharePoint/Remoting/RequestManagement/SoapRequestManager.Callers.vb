@@ -11,19 +11,19 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
     Partial Public Class SoapRequestManager
 
         Friend Sub CollectSubAreas(ByVal request As IAreaCollectRequest)
-            XXE9Q(request)
+            GatherAreas(request)
         End Sub
 
         Friend Sub CollectSubWebs(ByVal request As IWebCollectRequest)
-            lNIVfZ(request)
+            GatherWebs(request)
         End Sub
 
         Friend Sub CollectLists(ByVal request As IListCollectRequest, ByVal collectExtended As Boolean, ByVal outputFilePath As String)
-            aay(request, collectExtended, outputFilePath)
+            GatherLists(request, collectExtended, outputFilePath)
         End Sub
 
         Friend Sub CollectListsBySearchQuery(ByVal request As IListCollectQueryRequest)
-            aaz(request)
+            GatherListsByQuery(request)
         End Sub
 
         Friend Sub CollectFileVerisions(ByVal request As IVersionCollectRequest)
@@ -47,11 +47,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         End Sub
 
         Friend Sub CollectMembers(ByVal request As IMemberCollectRequest, ByVal includeGroups As Boolean)
-            aaw(request, includeGroups)
+            GatherMembers(request, includeGroups)
         End Sub
 
         Friend Sub CollectPrincipals(ByVal request As IPrincipalCollectRequest)
-            aax(request)
+            GatherPrincipals(request)
         End Sub
 
         Friend Sub CollectSearchResults(ByVal request As ISearchCollectRequest, ByVal collectAll As Boolean)
@@ -70,7 +70,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ResumeCollect(collectorID)
         End Sub
 
-        Friend Function abf(ByVal areaService As AreaService, ByVal applyToAreaId As Guid, ByVal selectedAreaUrl As String) As Guid
+        Friend Function FetchAreaId(ByVal areaService As AreaService, ByVal applyToAreaId As Guid, ByVal selectedAreaUrl As String) As Guid
             Return FetchArea(areaService, applyToAreaId, selectedAreaUrl)
         End Function
 
@@ -199,11 +199,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         End Function
 
         Friend Sub CollectListInventory(ByVal request As ICollectInventoryRequest, ByVal collectExtended As Boolean, ByVal web As SPWeb, ByVal librariesOnly As Boolean, ByVal outputFilePath As String)
-            aay(request, collectExtended, web, librariesOnly, outputFilePath)
+            GatherLists(request, collectExtended, web, librariesOnly, outputFilePath)
         End Sub
 
         Friend Sub CollectWebInventory(ByVal request As ICollectInventoryRequest)
-            lNIVfZ(request)
+            GatherWebs(request)
         End Sub
 
         Friend Function ConnectSearchService(ByVal request As IServiceRequest) As IService

@@ -15,7 +15,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' <summary>
         ''' Collects the subwebs present in the URL specified by the user
         ''' </summary>        
-        Friend Sub lNIVfZ(ByVal request As ICollectInventoryRequest)
+        Friend Sub GatherWebs(ByVal request As ICollectInventoryRequest)
             Dim webService As Pelvera.SharePoint.Remoting.WebManagement.Webs = Nothing
             Dim webNodes As XmlNode = Nothing
 
@@ -93,7 +93,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' no path, each list node is reported as it stands. Otherwise each list is parsed and
         ''' reported, honouring cancellation and CollectLibrariesOnly.
         ''' </summary>
-        Friend Sub aay(ByVal request As IListCollectRequest, ByVal collectExtended As Boolean, Optional ByVal outputFilePath As String = "")
+        Friend Sub GatherLists(ByVal request As IListCollectRequest, ByVal collectExtended As Boolean, Optional ByVal outputFilePath As String = "")
             '' Creating the list service reference and setting the URL propety
             Dim listService As Pelvera.SharePoint.Remoting.ListManagement.Lists = Nothing
             Dim listCollection As XmlNode
@@ -281,7 +281,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' with an absolute URL built from web.Url, and it filters on the librariesOnly argument
         ''' instead of request.CollectLibrariesOnly.
         ''' </summary>
-        Friend Sub aay(ByVal request As ICollectInventoryRequest, ByVal collectExtended As Boolean, ByVal web As SPWeb, ByVal librariesOnly As Boolean, Optional ByVal outputFilePath As String = "")
+        Friend Sub GatherLists(ByVal request As ICollectInventoryRequest, ByVal collectExtended As Boolean, ByVal web As SPWeb, ByVal librariesOnly As Boolean, Optional ByVal outputFilePath As String = "")
             '' Creating the list service reference and setting the URL propety
             Dim listService As Pelvera.SharePoint.Remoting.ListManagement.Lists = Nothing
             Dim listCollection As XmlNode
@@ -441,7 +441,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' the list collection. Errors are logged and not rethrown, so a failure looks like an
         ''' empty result to the caller.
         ''' </summary>
-        Friend Sub aaz(ByVal request As IListCollectQueryRequest)
+        Friend Sub GatherListsByQuery(ByVal request As IListCollectQueryRequest)
             Dim listService As Pelvera.SharePoint.Remoting.ListManagement.Lists = Nothing
             Dim listNodes As XmlNodeList
 

@@ -33,7 +33,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' deduplicated, so a login found both on the site and in a group is reported more than
         ''' once.
         ''' </summary>
-        Friend Sub aaw(ByVal request As IMemberCollectRequest, ByVal includeGroups As Boolean)
+        Friend Sub GatherMembers(ByVal request As IMemberCollectRequest, ByVal includeGroups As Boolean)
             Dim users As System.Xml.XmlElement = Nothing
             Dim groups As System.Xml.XmlElement = Nothing
             Dim groupUsers As System.Xml.XmlElement = Nothing
@@ -137,7 +137,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         End Sub
 
-        Friend Sub aax(ByVal request As IPrincipalCollectRequest)
+        Friend Sub GatherPrincipals(ByVal request As IPrincipalCollectRequest)
             Dim service As PeopleManagement.People = Nothing
             Dim principals As PeopleManagement.PrincipalInfo() = Nothing
             Try
@@ -350,7 +350,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     service.Url = HttpRequestManager.GetManagementUrl(strWebUrl, HttpRequestManager.SPWebServiceManagementName.Area)
                     service.Credentials = Me.Credentials
                     Me.zv.AssociateCredentialConfiguration(service, strWebUrl)
-                    areaID = Me.abf(service, homeAreaID, strRelativeWebUrl)
+                    areaID = Me.FetchAreaId(service, homeAreaID, strRelativeWebUrl)
                 End If
             Catch ex As Exception
                 Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetHomeAreaID", strWebUrl, ex.Message)
@@ -450,7 +450,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' Collects only the direct subareas of request.AreaGuid. An empty AreaGuid collects
         ''' nothing and raises no error.
         ''' </summary>
-        Friend Sub XXE9Q(ByVal request As IAreaCollectRequest)
+        Friend Sub GatherAreas(ByVal request As IAreaCollectRequest)
             Dim service As Pelvera.SharePoint.Remoting.AreaManagement.AreaService = Nothing
             Try
                 service = New Pelvera.SharePoint.Remoting.AreaManagement.AreaService
@@ -483,7 +483,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             End Try
         End Sub
 
-        Friend Sub lNIVfZ(ByVal request As IWebCollectRequest)
+        Friend Sub GatherWebs(ByVal request As IWebCollectRequest)
             Dim service As Pelvera.SharePoint.Remoting.WebManagement.Webs = Nothing
             Dim webCollection As XmlNode = Nothing
             Try
