@@ -1750,7 +1750,7 @@ check_loop:
             Dim associatedPermissions As System.Collections.Generic.List(Of Microsoft.SharePoint.Client.RoleAssignment) = New System.Collections.Generic.List(Of Microsoft.SharePoint.Client.RoleAssignment)()
 
             Try
-                associatedPermissions = Me.ParentWeb.RequestManager.CSOM.gd(Me.ParentWeb, Me.ContainingList.ID, CStr(Me.ID), hasUniqueRoleAssignment)
+                associatedPermissions = Me.ParentWeb.RequestManager.CSOM.GetItemPermissions(Me.ParentWeb, Me.ContainingList.ID, CStr(Me.ID), hasUniqueRoleAssignment)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPListItem", "GetAssociatedPermissionForItem", "Preparation", ex.Message)
             End Try

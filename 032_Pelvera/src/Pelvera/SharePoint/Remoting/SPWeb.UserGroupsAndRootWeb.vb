@@ -259,7 +259,7 @@ Partial Public Class SPWeb
         Try
             ' On any exception the empty list created above is returned, so callers get an empty
             ' result instead of an exception.
-            _Returnlist = RequestManager.CSOM.SOqZm(Me)
+            _Returnlist = RequestManager.CSOM.GetWebPermissions(Me)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetAssociatedPermissionForweb", "Preparation", ex.Message)
         End Try

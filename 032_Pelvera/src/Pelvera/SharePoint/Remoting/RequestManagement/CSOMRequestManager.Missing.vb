@@ -189,7 +189,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return GetAssociatedPermission(web, listId, itemId, hasUniqueRole)
         End Function
 
-        Friend Function gd(ByVal web As SPWeb, ByVal listId As Guid, ByVal itemId As String, ByRef hasUniqueRole As Boolean) As List(Of RoleAssignment)
+        Friend Function GetItemPermissions(ByVal web As SPWeb, ByVal listId As Guid, ByVal itemId As String, ByRef hasUniqueRole As Boolean) As List(Of RoleAssignment)
             Return GetAssociatedPermission(web, listId, itemId, hasUniqueRole)
         End Function
 
@@ -198,7 +198,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return RoleAssignmentsOf(context, context.Web.Lists.GetById(listId), False)
         End Function
 
-        Friend Function SOqZm(ByVal web As SPWeb) As List(Of RoleAssignment)
+        Friend Function GetWebPermissions(ByVal web As SPWeb) As List(Of RoleAssignment)
             Dim context As ClientContext = m_HttpRequestManager.CreateClientContext(web.Url)
             Return RoleAssignmentsOf(context, context.Web, False)
         End Function
