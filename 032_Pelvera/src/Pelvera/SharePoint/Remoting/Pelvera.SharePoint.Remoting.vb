@@ -20,13 +20,13 @@ Namespace Pelvera.SharePoint.Remoting
         Implements IRemoteObject
         Implements ICopyable(Of SPWeb, XWebCreate, XWebUpdate)
 
-        Private bfp As SPVersion
-        Private GZrhvZ As SPWeb
-        Private bgf As Area
-        Private bgg As Guid
-        Private OQE4y As Boolean
-        Dim vKpYU As SPDefinitionManager
-        Private sEMdWZ As SearchService
+        Private _siteVersion As SPVersion
+        Private _loadedParentWeb As SPWeb
+        Private _associatedArea As Area
+        Private _metadataWebId As Guid
+        Private _areaAssociated As Boolean
+        Dim _definitionManager As SPDefinitionManager
+        Private _connectedSearchService As SearchService
 
         Private Sub LoadParentWeb()
             Dim parentUrl As String = String.Empty
@@ -37,23 +37,23 @@ Namespace Pelvera.SharePoint.Remoting
                     parentUrl = Me.Url.Remove(Me.Url.LastIndexOfAny("/"))
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadParentWeb", "Mounting parent web", parentUrl, Me.Url)
                     ' A parent shorter than the top root URL would lie above the site collection,
-                    ' so the top root web gets no parent here and GZrhvZ stays unchanged.
+                    ' so the top root web gets no parent here and _loadedParentWeb stays unchanged.
                     If ((parentUrl.Length >= Me.TopRoot.Url.Length)) Then
-                        GZrhvZ = Me.RequestManager.CSOM.ez1vg(parentUrl)
+                        _loadedParentWeb = Me.RequestManager.CSOM.ez1vg(parentUrl)
                     End If
                 Else
                     parentUrl = Me.Url.Remove(Me.Url.LastIndexOfAny("/"))
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadParentWeb", "Mounting parent web", parentUrl, Me.Url)
-                    GZrhvZ = Me.RequestManager.Soap.GetRemoteWeb(parentUrl, Nothing)
+                    _loadedParentWeb = Me.RequestManager.Soap.GetRemoteWeb(parentUrl, Nothing)
                 End If
             Catch ex As Exception
-                GZrhvZ = Nothing
+                _loadedParentWeb = Nothing
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "LoadParentWeb", parentUrl, Me.Url, ex.Message)
             End Try
         End Sub
 
         Private Sub AssociateArea()
-            If ((Me.OQE4y = False)) Then
+            If ((Me._areaAssociated = False)) Then
                 Try
                     Dim homeAreaID As Guid
                     Dim SiteAreaID As Guid
@@ -64,26 +64,26 @@ Namespace Pelvera.SharePoint.Remoting
                             SiteAreaID = Guid.Empty
                             homeAreaID = Me.RequestManager.Soap.GetHomeAreaID(Me.Url)
                             SiteAreaID = Me.RequestManager.Soap.GetAreaID(Me.Url)
-                            ' An empty area ID leaves bgf and the site type untouched.
+                            ' An empty area ID leaves _associatedArea and the site type untouched.
                             If (Not SiteAreaID.Equals(Guid.Empty)) Then
-                                Me.bgf = New Area(Me.RequestManager, Me, SiteAreaID, Me.Title, Me.Url)
+                                Me._associatedArea = New Area(Me.RequestManager, Me, SiteAreaID, Me.Title, Me.Url)
                                 ' The site type becomes PortalSite only when the site's area is
                                 ' the home area. Any other area ID makes it an Area.
                                 If Object.Equals(SiteAreaID, homeAreaID) Then
-                                    Me.bfp.SiteType = SPSiteType.PortalSite
+                                    Me._siteVersion.SiteType = SPSiteType.PortalSite
                                 Else
-                                    Me.bfp.SiteType = SPSiteType.Area
+                                    Me._siteVersion.SiteType = SPSiteType.Area
                                 End If
                             End If
                         End If
                     Catch f As Exception
-                        Me.bgf = Nothing
+                        Me._associatedArea = Nothing
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPTreeView", "AssociateArea", Me.Url, f.Message)
                     End Try
                 Finally
                     ' Set in Finally so the lookup runs at most once, even when it failed. A
                     ' failed lookup is not retried.
-                    Me.OQE4y = True
+                    Me._areaAssociated = True
                 End Try
             End If
         End Sub
@@ -123,13 +123,13 @@ Namespace Pelvera.SharePoint.Remoting
 
         Private ReadOnly Property CanDefineObjects() As Boolean
             Get
-                ' An empty bgg means the web metadata has not been loaded yet, so it is loaded on
+                ' An empty _metadataWebId means the web metadata has not been loaded yet, so it is loaded on
                 ' first use.
-                If Me.bgg.Equals(Guid.Empty) Then
+                If Me._metadataWebId.Equals(Guid.Empty) Then
                     LoadWebMetadata()
                 End If
-                Return ((Not Me.vKpYU Is Nothing) _
-                            AndAlso vKpYU.CanDefineSharePointObjects)
+                Return ((Not Me._definitionManager Is Nothing) _
+                            AndAlso _definitionManager.CanDefineSharePointObjects)
             End Get
         End Property
 
@@ -140,15 +140,15 @@ Namespace Pelvera.SharePoint.Remoting
             ' Families numbered 2 or below reuse the cached service once connected. Higher
             ' families build a new connector and replace the service on every call.
             If ((CType(Me.RequestManager.VersionFamily, Integer) <= 2)) Then
-                If (Me.sEMdWZ Is Nothing) Then
+                If (Me._connectedSearchService Is Nothing) Then
                     Try
                         searchConnector2007 = New SingleSiteSearchHandler(Me)
-                        Me.sEMdWZ = CType(searchConnector2007.ConnectService, SearchService)
+                        Me._connectedSearchService = CType(searchConnector2007.ConnectService, SearchService)
                     Catch ex2007 As Exception
                         ' A failed connection returns False and clears the cached service, so the
                         ' next call tries again.
                         rslt = False
-                        Me.sEMdWZ = Nothing
+                        Me._connectedSearchService = Nothing
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "ConnectSearchService", ex2007.Message)
                     End Try
                 End If
@@ -156,10 +156,10 @@ Namespace Pelvera.SharePoint.Remoting
                 If (searchConnector2010 Is Nothing) Then
                     Try
                         searchConnector2010 = New EnterpriseSearchServiceRequest(Me)
-                        Me.sEMdWZ = CType(searchConnector2010.ConnectService, SearchService)
+                        Me._connectedSearchService = CType(searchConnector2010.ConnectService, SearchService)
                     Catch ex2010 As Exception
                         rslt = False
-                        Me.sEMdWZ = Nothing
+                        Me._connectedSearchService = Nothing
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "ConnectSearchService", ex2010.Message)
                     End Try
                 End If
@@ -203,7 +203,7 @@ Namespace Pelvera.SharePoint.Remoting
                 xwuResult.SortOrder = source.SortOrder
                 ' Reads source's definition manager field directly, so source's metadata is not
                 ' loaded here. Without that capability, UpdateType keeps its default.
-                If (source.vKpYU.CanDefineSharePointObjects) Then
+                If (source._definitionManager.CanDefineSharePointObjects) Then
                     xwuResult.UpdateType = (WebUpdateType.UpdateTimeZone _
                                     Or WebUpdateType.UpdateSortOrder)
                 End If
@@ -538,13 +538,13 @@ Namespace Pelvera.SharePoint.Remoting
                 ' An ID of zero or below skips the lookup and the DispatchMemberObject call.
                 If Me._idx > 0 Then
                     ' The site user and group table is built and loaded only on first use.
-                    If Me._parentWeb.rwLvAZ Is Nothing Then
+                    If Me._parentWeb.SiteUserGroupTable Is Nothing Then
                         Me._parentWeb.InitializeSiteUserGroupTable()
                         Me._parentWeb.LoadSiteUserGroupTable(False)
                     End If
                     Try
-                        If (Not Me._parentWeb.rwLvAZ Is Nothing) Then
-                            rows = Me._parentWeb.rwLvAZ.Select(("ID=" + StringFormat.Quotes(Me._idx)))
+                        If (Not Me._parentWeb.SiteUserGroupTable Is Nothing) Then
+                            rows = Me._parentWeb.SiteUserGroupTable.Select(("ID=" + StringFormat.Quotes(Me._idx)))
                             ' Only exactly one matching row is accepted. No match or several
                             ' matches leave userGroupRow as Nothing.
                             If rows IsNot Nothing AndAlso rows.Length = 1 Then

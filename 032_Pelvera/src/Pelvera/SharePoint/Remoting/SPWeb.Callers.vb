@@ -103,10 +103,10 @@ Namespace Pelvera.SharePoint.Remoting
 
         Private Sub LoadSearchService()
             ConnectSearchService()
-            Me._searchService = Me.sEMdWZ
+            Me._searchService = Me._connectedSearchService
         End Sub
 
-        Friend ReadOnly Property rwLvAZ() As Schema.SiteUserGroup.UserGroupDataTable
+        Friend ReadOnly Property SiteUserGroupTable() As Schema.SiteUserGroup.UserGroupDataTable
             Get
                 Return _SiteGroup
             End Get
@@ -128,7 +128,7 @@ Namespace Pelvera.SharePoint.Remoting
                 context.ExecuteQuery()
                 _ID = web.Id
                 _webGuid = web.Id
-                bgg = web.Id
+                _metadataWebId = web.Id
                 _HasUnqiqueSecurity = Not web.HasUniqueRoleAssignments
                 _LCID = CInt(web.Language)
                 _WebTemplate = web.WebTemplate
