@@ -18,24 +18,24 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 #End If
 
 #If False Then ' repeat of the declaration in SoapRequestManager.WebsAndAreas/.ViewsItemsAndFileVersions
-        Private VCpRP As ListItemCollector
+        Private _currentCollector As ListItemCollector
 #End If
 
         Private zw As ListItemCollector
 
 #If False Then ' repeat of the declaration in SoapRequestManager.WebsAndAreas/.ViewsItemsAndFileVersions
-        Private zx As Dictionary(Of Guid, ListItemCollector)
+        Private _suspendedCollectors As Dictionary(Of Guid, ListItemCollector)
 #End If
 
         Public Sub CleanupSuspendedCollector(ByVal collectorID As Guid)
             Try
 
-                If (zx.ContainsKey(collectorID)) Then
+                If (_suspendedCollectors.ContainsKey(collectorID)) Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CleanupSuspendedCollectors", "Cleaning up collector: ", collectorID.ToString())
-                    Dim currentCollector As ListItemCollector = zx(collectorID)
-                    ' The entry is removed before Dispose runs, so even if Dispose throws, zx no
+                    Dim currentCollector As ListItemCollector = _suspendedCollectors(collectorID)
+                    ' The entry is removed before Dispose runs, so even if Dispose throws, _suspendedCollectors no
                     ' longer holds the collector. The outer Catch only logs the failure.
-                    zx.Remove(collectorID)
+                    _suspendedCollectors.Remove(collectorID)
                     currentCollector.Dispose()
                 Else
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CleanupSuspendedCollector", collectorID, "Not Found")
@@ -46,16 +46,16 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         End Sub
 
         ''' <summary>
-        ''' Does nothing when zx is Nothing. After it runs, zx is empty but still usable.
+        ''' Does nothing when _suspendedCollectors is Nothing. After it runs, _suspendedCollectors is empty but still usable.
         ''' </summary>
         Public Sub CleanupSuspendedCollectors()
             Try
 
-                If (zx IsNot Nothing) Then
+                If (_suspendedCollectors IsNot Nothing) Then
                     ' Each Dispose has its own Try so one failing collector does not stop the rest
                     ' from being disposed. Clearing waits until after the loop, because changing a
                     ' Dictionary during For Each throws InvalidOperationException.
-                    For Each currentCollector As ListItemCollector In zx.Values
+                    For Each currentCollector As ListItemCollector In _suspendedCollectors.Values
                         Try
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CleanupSuspendedCollectors", "Cleaning up collector: ", currentCollector.CollectorID.ToString())
                             currentCollector.Dispose()
@@ -63,7 +63,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CleanupSuspendedCollectors", "Inner Loop", ex.Message)
                         End Try
                     Next
-                    zx.Clear()
+                    _suspendedCollectors.Clear()
                 End If
 
             Catch ex As Exception
@@ -78,8 +78,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Friend Sub CancelCollect()
             Try
 
-                If (VCpRP IsNot Nothing) Then
-                    VCpRP.CancelCollect()
+                If (_currentCollector IsNot Nothing) Then
+                    _currentCollector.CancelCollect()
                 End If
 
                 If (zw IsNot Nothing) Then
@@ -93,17 +93,17 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Friend Function SuspendCollect() As Guid
             ' New Guid() is Guid.Empty. That is returned when there is no current collector, when
-            ' zx is Nothing, or when an exception occurs.
+            ' _suspendedCollectors is Nothing, or when an exception occurs.
             SuspendCollect = New Guid()
             Try
 
-                If (VCpRP IsNot Nothing AndAlso zx IsNot Nothing) Then
-                    SuspendCollect = VCpRP.CollectorID
+                If (_currentCollector IsNot Nothing AndAlso _suspendedCollectors IsNot Nothing) Then
+                    SuspendCollect = _currentCollector.CollectorID
                     ' The guard keeps Add from throwing ArgumentException on a duplicate key.
                     ' Suspending the same collector twice returns the same ID and stores it once.
-                    ' VCpRP is left set.
-                    If (Not zx.ContainsKey(VCpRP.CollectorID)) Then
-                        zx.Add(VCpRP.CollectorID, VCpRP)
+                    ' _currentCollector is left set.
+                    If (Not _suspendedCollectors.ContainsKey(_currentCollector.CollectorID)) Then
+                        _suspendedCollectors.Add(_currentCollector.CollectorID, _currentCollector)
                     End If
                 End If
             Catch ex As Exception
@@ -115,15 +115,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Friend Sub ResumeCollect(ByVal collectorID As Guid)
             Try
 
-                ' If zx is Nothing, the NullReferenceException is caught and logged and nothing
+                ' If _suspendedCollectors is Nothing, the NullReferenceException is caught and logged and nothing
                 ' changes.
-                If (zx.ContainsKey(collectorID)) Then
+                If (_suspendedCollectors.ContainsKey(collectorID)) Then
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "ResumeCollect", collectorID, "Found")
-                    ' Resuming does not remove the entry from zx, so a later
+                    ' Resuming does not remove the entry from _suspendedCollectors, so a later
                     ' CleanupSuspendedCollectors call still disposes this collector even while it
-                    ' is current again in VCpRP.
-                    VCpRP = zx(collectorID)
-                    VCpRP.ResumeCollect()
+                    ' is current again in _currentCollector.
+                    _currentCollector = _suspendedCollectors(collectorID)
+                    _currentCollector.ResumeCollect()
                 Else
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "ResumeCollect", collectorID, "Not Found")
                 End If

@@ -8,7 +8,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
     Partial Public Class SoapRequestManager
 
         Private zs As ListItemCollectorCache
-        Private VCpRP As ListItemCollector
+        Private _currentCollector As ListItemCollector
 
 #Region "Request - View Collection"
 
@@ -152,7 +152,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 #Region "Request - List Item Collection"
 
         ''' <summary>
-        ''' Runs one item collection with its own collector, recorded in VCpRP. Errors are logged
+        ''' Runs one item collection with its own collector, recorded in _currentCollector. Errors are logged
         ''' with the inner exception's message and stack trace, not rethrown.
         ''' </summary>
         Friend Sub CollectListItems(ByVal request As Pelvera.SharePoint.Remoting.RequestManagement.IListItemCollectRequest, _
@@ -161,7 +161,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim collector As ListItemCollector = Nothing
             Try
                 collector = New ListItemCollector(Me.zv, request, includeDetails, Nothing)
-                Me.VCpRP = collector
+                Me._currentCollector = collector
                 ' A pending cancel skips collection, but the collector is still disposed or kept
                 ' as below.
                 If Not Me.zv.CancelRequested Then
@@ -177,9 +177,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItem", ex.Message, innerMessage, innerStackTrace)
             Finally
                 If Not collector Is Nothing Then
-                    ' A collector whose ID is in zx is left undisposed and stays usable after this
+                    ' A collector whose ID is in _suspendedCollectors is left undisposed and stays usable after this
                     ' method returns. Every other collector is disposed here.
-                    If Me.zx.ContainsKey(collector.CollectorID) Then
+                    If Me._suspendedCollectors.ContainsKey(collector.CollectorID) Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItem", collector.CollectorID, "Detected as suspended, then dispose is skipped")
                     Else
                         collector.Dispose()

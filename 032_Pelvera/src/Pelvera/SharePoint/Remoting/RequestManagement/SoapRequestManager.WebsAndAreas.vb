@@ -14,12 +14,12 @@ Imports System.Xml
 Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
     Partial Public Class SoapRequestManager
-        Friend zYLOCZ As XmlElement = Nothing
-        Friend zt As Guid = Guid.Empty
-        Friend zu As DateTime = Date.Now
-        Private y9Vwf As System.Net.ICredentials
+        Friend _cachedListXml As XmlElement = Nothing
+        Friend _cachedListId As Guid = Guid.Empty
+        Friend _cachedListTime As DateTime = Date.Now
+        Private _credentials As System.Net.ICredentials
         Private zv As HttpRequestManager
-        Private zx As New Dictionary(Of Guid, ListItemCollector)
+        Private _suspendedCollectors As New Dictionary(Of Guid, ListItemCollector)
         Private zy As Integer = 0
         Private zz As Integer = 0
         Private aaa As Integer = 0
@@ -171,7 +171,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' </summary>
         Friend Sub New(ByVal manager As HttpRequestManager)
             Me.zv = manager
-            Me.y9Vwf = zv.Credentials
+            Me._credentials = zv.Credentials
             ' The other SoapRequestManager files read the same manager and credentials under
             ' these names.
             Me._httpRequestManager = manager

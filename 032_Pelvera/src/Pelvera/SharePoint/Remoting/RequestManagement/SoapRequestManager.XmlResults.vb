@@ -268,13 +268,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         End Function
 
         ''' <summary>
-        ''' Clearing only zYLOCZ is enough: the cache check needs it to be non-null, so the next
-        ''' GetListXmlResult call fetches again whatever zt and zu hold.
+        ''' Clearing only _cachedListXml is enough: the cache check needs it to be non-null, so the next
+        ''' GetListXmlResult call fetches again whatever _cachedListId and _cachedListTime hold.
         ''' </summary>
         Friend Sub ResetListXmlResultCache()
             Try
-                If Not Me.zYLOCZ Is Nothing Then
-                    Me.zYLOCZ = Nothing
+                If Not Me._cachedListXml Is Nothing Then
+                    Me._cachedListXml = Nothing
                 End If
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "RestListXMlResultCache", ex.Message)
@@ -299,8 +299,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ' and is under 30 minutes old. One fetched 29 minutes ago is reused; one 30 or
                 ' more minutes old is fetched again. A hit returns the cached instance itself, not
                 ' a copy.
-                If Not (Me.zYLOCZ Is Nothing OrElse Not zt.Equals(listId) OrElse DateTime.Now.Subtract(zu).TotalMinutes >= 30) Then
-                    Return Me.zYLOCZ
+                If Not (Me._cachedListXml Is Nothing OrElse Not _cachedListId.Equals(listId) OrElse DateTime.Now.Subtract(_cachedListTime).TotalMinutes >= 30) Then
+                    Return Me._cachedListXml
                 End If
 
                 _lObj = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
@@ -431,13 +431,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ' success a deep copy is stored, so later edits to the returned element do not reach
             ' the cache.
             If Not listResult Is Nothing Then
-                Me.zt = listId
-                Me.zYLOCZ = listResult.CloneNode(True)
-                Me.zu = DateTime.Now
+                Me._cachedListId = listId
+                Me._cachedListXml = listResult.CloneNode(True)
+                Me._cachedListTime = DateTime.Now
             Else
-                Me.zt = Guid.Empty
-                Me.zYLOCZ = Nothing
-                Me.zu = Nothing
+                Me._cachedListId = Guid.Empty
+                Me._cachedListXml = Nothing
+                Me._cachedListTime = Nothing
             End If
 
             Return listResult
