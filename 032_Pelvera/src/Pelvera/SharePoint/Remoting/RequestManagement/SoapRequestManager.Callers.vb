@@ -82,7 +82,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return GetListItemVersionsXmlResult(webUrl, listID, itemID, viewFields)
         End Function
 
-        Friend Function r6tE3Z(ByVal url As String, ByVal listId As Guid, ByVal listTitle As String, ByVal retry As Boolean) As XmlElement
+        Friend Function FetchListXml(ByVal url As String, ByVal listId As Guid, ByVal listTitle As String, ByVal retry As Boolean) As XmlElement
             Return GetListXmlResult(url, listId, listTitle, retry)
         End Function
 
@@ -264,7 +264,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     cache.CachedListGuid = csj.ListGuid
                     cache.CachedFieldTypes = csk.acx
                     cache.CachedFolders = csk.adf
-                    cache.CachedItems = csk.dc5GX
+                    cache.CachedItems = csk.FieldBatches
                 End Sub
             End Class
 
@@ -304,7 +304,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End Get
             End Property
 
-            Friend ReadOnly Property dc5GX() As List(Of String)
+            Friend ReadOnly Property FieldBatches() As List(Of String)
                 Get
                     Return CachedItems
                 End Get

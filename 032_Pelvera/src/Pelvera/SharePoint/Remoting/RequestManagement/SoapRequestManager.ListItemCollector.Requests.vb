@@ -11,7 +11,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Implements IDisposable
             ''' <summary>
             ''' When acf is set, this collector may take over its field map (adv), lookup list (adu)
-            ''' and field batches (dc5GX) instead of reading the list schema itself.
+            ''' and field batches (FieldBatches) instead of reading the list schema itself.
             ''' </summary>
             Private acf As SoapRequestManager.ListItemCollectorCache
 
@@ -36,7 +36,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private T5A7QZ As Integer
             Private acu As DataSet
             Private acv As DataTable
-            Private XvBOXZ As DataTable
+            Private _metadataPropertiesTable As DataTable
             Private JojzH As DataRow
             ''' <summary>
             ''' Maps each matched field's internal name to its field type. Hashtable.Add throws on a
@@ -63,14 +63,14 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' One ViewFields inner XML string per request. SendCollectListItemRequest sends entry
             ''' adh.
             ''' </summary>
-            Friend dc5GX As List(Of String)
+            Friend FieldBatches As List(Of String)
 
             ''' <summary>
             ''' adh is the index of the next batch to send. adi holds the batch count.
             ''' </summary>
             Private adh As Integer
             Private adi As Integer
-            Private k1YOL As Integer
+            Private _serverTemplate As Integer
 
             Private adj As Integer
             Private adk As String
@@ -190,9 +190,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Dim listElement As XmlElement
                         ' A missing RootFolder, ServerTemplate or BaseType attribute, or a
                         ' non-numeric template or type, ends up in the outer handler.
-                        listElement = Me.acg.Soap.r6tE3Z(collectState.csj.Url, collectState.csj.ListGuid, "", False)
+                        listElement = Me.acg.Soap.FetchListXml(collectState.csj.Url, collectState.csj.ListGuid, "", False)
                         Me.ada = listElement.Attributes("RootFolder").Value
-                        Me.k1YOL = CInt(listElement.Attributes("ServerTemplate").Value)
+                        Me._serverTemplate = CInt(listElement.Attributes("ServerTemplate").Value)
                         Me.adj = CInt(listElement.Attributes("BaseType").Value)
                         ' An empty relative URL means the query targets the list's root folder.
                         If collectState.csj.RelativeUrl = String.Empty Then
@@ -204,7 +204,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Me.acv.Columns.Add("InternalName")
                             Me.acv.Columns.Add("DisplayName")
                             Me.acv.Columns.Add("Type")
-                            Me.XvBOXZ = New DataTable("MetadataProperties")
+                            Me._metadataPropertiesTable = New DataTable("MetadataProperties")
                             Dim fieldsElement As XmlElement
                             fieldsElement = listElement("Fields")
                             ' Every schema field is compared with every view field, trimmed and
@@ -239,7 +239,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             Me.JojzH("Type") = fieldType
                                             Me.acv.Rows.Add(Me.JojzH)
                                             Me.acx.Add(internalName, fieldType)
-                                            Me.XvBOXZ.Columns.Add(internalName)
+                                            Me._metadataPropertiesTable.Columns.Add(internalName)
                                             ' Lookups, and fields of the types iv accepts, are
                                             ' batched separately from the other fields.
                                             If isLookup OrElse HttpRequestManager.IsSupportedDeductFields(fieldType) Then
@@ -296,7 +296,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         End If
                         ' Every schema row must have a matching MetadataProperties column. On a
                         ' mismatch no batches are built and adh and adi are left unchanged.
-                        If collectState.csj.CollectResultType = RequestResultType.DataRow AndAlso Me.XvBOXZ.Columns.Count <> Me.acv.Rows.Count Then
+                        If collectState.csj.CollectResultType = RequestResultType.DataRow AndAlso Me._metadataPropertiesTable.Columns.Count <> Me.acv.Rows.Count Then
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("ListItemCollector", "CollectListItem", "An unexpected error seems to be occurred since there was a mismatch in schema and view fields detection")
                         Else
                             Dim otherFields As New StringBuilder
@@ -347,7 +347,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                             ' C. Batch 2 holds D and E. A pair can push a batch
                                             ' one ref past the threshold.
                                             If chunkCount >= Me.acg.ListViewLookupThreshold OrElse lookupIndex >= Me.ade OrElse chunkFull Then
-                                                dc5GX.Add(chunk.ToString())
+                                                FieldBatches.Add(chunk.ToString())
                                                 chunk.Clear()
                                                 chunkCount = 0
                                             End If
@@ -359,7 +359,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     For Each fieldName As String In acx.Keys
                                         otherFields.Append(String.Concat("<FieldRef Name='", fieldName, "' />"))
                                     Next
-                                    Me.dc5GX.Add(otherFields.ToString())
+                                    Me.FieldBatches.Add(otherFields.ToString())
                                 End If
 
                                 If Me.acf IsNot Nothing AndAlso collectState.csj.CollectResultType = RequestResultType.RawXml Then
@@ -369,12 +369,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Parallel.Invoke(collectActions)
                                 End If
                             Else
-                                Me.dc5GX = Me.acf.dc5GX
+                                Me.FieldBatches = Me.acf.FieldBatches
                             End If
 
                             ' Sending starts from the first batch.
                             Me.adh = 0
-                            Me.adi = Me.dc5GX.Count
+                            Me.adi = Me.FieldBatches.Count
                         End If
 
                         Me.acq = listElement("RegionalSettings")
@@ -427,7 +427,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     If collectState.csj.CollectResultType = RequestResultType.DataRow Then
                         Me.acu = New DataSet("Metadata")
                         Me.acu.Tables.Add(Me.acv)
-                        Me.acu.Tables.Add(Me.XvBOXZ)
+                        Me.acu.Tables.Add(Me._metadataPropertiesTable)
                     End If
                     Me.adb = 0
                     Me.adc = 0
@@ -450,9 +450,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private Sub SendCollectListItemRequest()
                 Me.EpQHT.OnPrepareCollect()
                 Try
-                    ' The batch replaces the view fields before the cancel check. An empty dc5GX
+                    ' The batch replaces the view fields before the cancel check. An empty FieldBatches
                     ' throws here and goes to the general handler.
-                    Me.acp.InnerXml = Me.dc5GX(adh)
+                    Me.acp.InnerXml = Me.FieldBatches(adh)
                     If Me.acg.CancelRequested Then
                         Me.CancelCollect()
                         Return
