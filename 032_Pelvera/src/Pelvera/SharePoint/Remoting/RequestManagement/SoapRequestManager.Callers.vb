@@ -221,11 +221,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Partial Private Class SearchListItemCollector
 
             Private Sub enterprisesearchService_QueryCompleted(ByVal sender As Object, ByVal e As EnterpriseSearchManagement.QueryCompletedEventArgs)
-                aeq(sender, e)
+                CollectEnterpriseSearchResultCompleted(sender, e)
             End Sub
 
             Private Sub standardSearchService_QueryCompleted(ByVal sender As Object, ByVal e As StandardSearchManagement.QueryCompletedEventArgs)
-                cujuw(sender, e)
+                CollectStandardSearchResultCompleted(sender, e)
             End Sub
 
             Private Sub aeo()

@@ -14,11 +14,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Private OdhI7Z As QueryService
             Private aee As XmlNodeList
             Private zheMJZ As XmlNode
-            Private mgR0fZ As Long
+            Private _totalAvailable As Long
             Private aeh As Long
             Private vedGhZ As Long
             Private aei As AutoResetEvent
-            Private d3LyT As Integer
+            Private _retryCount As Integer
             Private ctTJP As XmlDocument
             Private aej As XmlNodeList
             Private aek As Dictionary(Of String, String)
@@ -28,8 +28,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' <summary>
             ''' Search Query result event.
             ''' </summary>
-            Private Sub aeq(ByVal sender As Object, ByVal e As QueryCompletedEventArgs)
-                ' Every branch either hands the result to aer, which then decides when to set aei,
+            Private Sub CollectEnterpriseSearchResultCompleted(ByVal sender As Object, ByVal e As QueryCompletedEventArgs)
+                ' Every branch either hands the result to ProcessEnterpriseSearchResult, which then decides when to set aei,
                 ' or sets aei itself. A thread waiting on aei is therefore released on cancel,
                 ' error, empty result or exception. Cancelled and Error are tested before Result
                 ' is read.
@@ -45,7 +45,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me.aei.Set()
                     Else
                         If (Not e.Result Is Nothing) Then
-                            Me.aer(e.Result)
+                            Me.ProcessEnterpriseSearchResult(e.Result)
                         Else
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectEnterpriseSearchResultCompleted", "No error, but no result returned")
                             Me.aei.Set()
@@ -59,9 +59,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' <summary>
             ''' Standard Search Query result event.
             ''' </summary>
-            Private Sub cujuw(ByVal sender As Object, ByVal e As Pelvera.SharePoint.Remoting.StandardSearchManagement.QueryCompletedEventArgs)
-                ' Same rules as aeq, but for the standard search service. A non-null result goes
-                ' to sUPgeZ instead.
+            Private Sub CollectStandardSearchResultCompleted(ByVal sender As Object, ByVal e As Pelvera.SharePoint.Remoting.StandardSearchManagement.QueryCompletedEventArgs)
+                ' Same rules as CollectEnterpriseSearchResultCompleted, but for the standard search service. A non-null result goes
+                ' to ProcessStandardSearchResult instead.
                 Try
                     If e.Cancelled Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", "Operation has been cancelled by the user")
@@ -74,7 +74,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Me.aei.Set()
                     Else
                         If (Not e.Result Is Nothing) Then
-                            Me.sUPgeZ(e.Result)
+                            Me.ProcessStandardSearchResult(e.Result)
                         Else
                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager.SearchListItemCollector", "CollectStandardSearchResultCompleted", "No error, but no result returned")
                             Me.aei.Set()
@@ -88,21 +88,21 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ''' <summary>
             ''' Process query result.
             ''' </summary>
-            Private Sub aer(ByVal result As String)
+            Private Sub ProcessEnterpriseSearchResult(ByVal result As String)
                 Try
-                    ' d3LyT counts retries. A timeout or COM exception text retries while d3LyT is
+                    ' _retryCount counts retries. A timeout or COM exception text retries while _retryCount is
                     ' 0 to 5, so there are at most six 10-second waits in a row. At 6 these texts
-                    ' fall through to the d3LyT > 5 branch below. The thread running the
+                    ' fall through to the _retryCount > 5 branch below. The thread running the
                     ' completion callback blocks during each Sleep.
-                    If result.Contains("System.ServiceProcess.TimeoutException") And Me.d3LyT <= 5 Then
+                    If result.Contains("System.ServiceProcess.TimeoutException") And Me._retryCount <= 5 Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
                         Threading.Thread.Sleep(10000)
-                        Me.d3LyT += 1
+                        Me._retryCount += 1
                         Me.aeo()
-                    ElseIf result.Contains("System.Runtime.InteropServices.COMException") And Me.d3LyT <= 5 Then
+                    ElseIf result.Contains("System.Runtime.InteropServices.COMException") And Me._retryCount <= 5 Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", result)
                         Threading.Thread.Sleep(10000)
-                        Me.d3LyT += 1
+                        Me._retryCount += 1
                         Me.aeo()
                     ElseIf result.Contains("Microsoft.Office.Server.Search.Query.InvalidPropertyException") Then
                         Me.EpQHT.SearchQuery.ErrorMessage = ("Property doesn't exist or is used in a manner inconsistent with schema settings.")
@@ -125,12 +125,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     ElseIf result.Contains("ERROR_BAD_QUERY") Then
                         Me.aei.Set()
                         Return
-                    ElseIf Me.d3LyT > 5 Then
-                        Me.d3LyT = 0
+                    ElseIf Me._retryCount > 5 Then
+                        Me._retryCount = 0
                         Threading.Thread.Sleep(120000)
 
-                        ' aeq is detached from OdhI7Z before aem runs.
-                        RemoveHandler Me.OdhI7Z.QueryCompleted, AddressOf Me.aeq
+                        ' CollectEnterpriseSearchResultCompleted is detached from OdhI7Z before aem runs.
+                        RemoveHandler Me.OdhI7Z.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
                         Me.vedGhZ += 100
 
                         Me.ael += 1
@@ -144,9 +144,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                     Else
                         ' Any other answer resets the retry count, so the parse step below runs.
-                        Me.d3LyT = 0
+                        Me._retryCount = 0
                     End If
-                    If Me.d3LyT = 0 Then
+                    If Me._retryCount = 0 Then
 
                         Try
                             Me.ctTJP = New XmlDocument
@@ -155,7 +155,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             Me.ctTJP.LoadXml("<?xml version='1.0' encoding='utf-8' ?>" & result)
                             Me.aej = Me.ctTJP.GetElementsByTagName("Properties")
                             Me.aee = Me.ctTJP.GetElementsByTagName("TotalAvailable")
-                            Me.mgR0fZ = 0
+                            Me._totalAvailable = 0
                             Me.EpQHT.SearchQuery.Count = CStr(0)
                             If Not (Me.aee Is Nothing) Then
                                 ' Each TotalAvailable node overwrites the count, so the last
@@ -163,8 +163,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 ' earlier value; for example, "120" then "abc" gives 120.
                                 For Each Me.zheMJZ In Me.aee
                                     Try
-                                        Me.mgR0fZ = CLng(Me.zheMJZ.InnerText)
-                                        Me.EpQHT.SearchQuery.Count = CStr(Me.mgR0fZ)
+                                        Me._totalAvailable = CLng(Me.zheMJZ.InnerText)
+                                        Me.EpQHT.SearchQuery.Count = CStr(Me._totalAvailable)
                                     Catch ex As Exception
                                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessEnterpriseSearchResult", "Processing count node list", ex.Message)
                                     End Try
@@ -269,7 +269,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                         searchResult.ListUrl = path.Substring(0, path.LastIndexOf("/"))
                                     End If
                                     ' Every hit carries the total hit count, not its own position.
-                                    searchResult.ItemCount = Me.mgR0fZ
+                                    searchResult.ItemCount = Me._totalAvailable
                                     ''Fire collect event
                                     Me.EpQHT.OnCollect(searchResult)
 
@@ -296,9 +296,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Else
                         ' On the retry paths aei is not set. aeh changes only when the retry count
                         ' reaches 3 (to 10) or 5 (to 5).
-                        If Me.d3LyT = 3 Then
+                        If Me._retryCount = 3 Then
                             Me.aeh = 10
-                        ElseIf Me.d3LyT = 5 Then
+                        ElseIf Me._retryCount = 5 Then
                             Me.aeh = 5
                         End If
                     End If

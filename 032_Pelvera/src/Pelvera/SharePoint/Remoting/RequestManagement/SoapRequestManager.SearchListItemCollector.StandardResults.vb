@@ -8,26 +8,26 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
         Partial Private Class SearchListItemCollector
 
-            Private Sub sUPgeZ(ByVal searchResult As String)
+            Private Sub ProcessStandardSearchResult(ByVal searchResult As String)
                 Try
-                    ' A timeout reply is retried while d3LyT is 0 to 5, so at most six retries
-                    ' happen before d3LyT reaches 6 and the longer pause below applies. The
+                    ' A timeout reply is retried while _retryCount is 0 to 5, so at most six retries
+                    ' happen before _retryCount reaches 6 and the longer pause below applies. The
                     ' timeout test runs before the COM test, so it wins when a reply contains
                     ' both.
-                    Dim isMatch As Boolean = searchResult.Contains("System.ServiceProcess.TimeoutException") And Me.d3LyT <= 5
+                    Dim isMatch As Boolean = searchResult.Contains("System.ServiceProcess.TimeoutException") And Me._retryCount <= 5
                     If isMatch Then
-                        Me.d3LyT = (Me.d3LyT + 1)
+                        Me._retryCount = (Me._retryCount + 1)
                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
                         ' Blocks the calling thread for 10 seconds before aep is called again.
-                        ' d3LyT stays non-zero, so this reply is not parsed and aei is not set
+                        ' _retryCount stays non-zero, so this reply is not parsed and aei is not set
                         ' here.
                         Thread.Sleep(10000)
                         Me.aep()
 
                     Else
-                        isMatch = searchResult.Contains("System.Runtime.InteropServices.COMException") And Me.d3LyT <= 5
+                        isMatch = searchResult.Contains("System.Runtime.InteropServices.COMException") And Me._retryCount <= 5
                         If isMatch Then
-                            Me.d3LyT = (Me.d3LyT + 1)
+                            Me._retryCount = (Me._retryCount + 1)
                             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", searchResult)
                             Thread.Sleep(10000)
                             Me.aep()
@@ -79,12 +79,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                 ' minute pauses and vedGhZ grows by 100 per pause, so after three
                                 ' pauses it is 300 higher. Below 5, aem is called again; above 5,
                                 ' the wait is released. At exactly 5 neither branch returns, so
-                                ' d3LyT is reset and this reply is parsed below.
-                                isMatch = Me.d3LyT > 5
+                                ' _retryCount is reset and this reply is parsed below.
+                                isMatch = Me._retryCount > 5
                                 If isMatch Then
-                                    Me.d3LyT = 0
+                                    Me._retryCount = 0
                                     Thread.Sleep(120000)
-                                    RemoveHandler Me.OdhI7Z.QueryCompleted, AddressOf Me.aeq
+                                    RemoveHandler Me.OdhI7Z.QueryCompleted, AddressOf Me.CollectEnterpriseSearchResultCompleted
                                     Me.vedGhZ = (Me.vedGhZ + 100)
                                     Me.ael = (Me.ael + 1)
 
@@ -102,13 +102,13 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                                 End If
 
-                                ' Resetting d3LyT lets the parsing block below run.
-                                Me.d3LyT = 0
+                                ' Resetting _retryCount lets the parsing block below run.
+                                Me._retryCount = 0
                             End If
                         End If
                     End If
 
-                    isMatch = (Me.d3LyT = 0)
+                    isMatch = (Me._retryCount = 0)
                     If isMatch Then
                         Try
                             Me.ctTJP = New System.Xml.XmlDocument()
@@ -120,15 +120,15 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                             ' With several TotalAvailable nodes, the last one that parses as a
                             ' number wins. One that fails to parse is logged and the earlier value
                             ' is kept.
-                            Me.mgR0fZ = 0
+                            Me._totalAvailable = 0
                             Me.EpQHT.SearchQuery.Count = CStr(0)
                             isMatch = (Not (Me.aee) Is Nothing)
                             If isMatch Then
                                 For Each countNode As XmlNode In Me.aee
                                     Me.zheMJZ = countNode
                                     Try
-                                        Me.mgR0fZ = CLng(Me.zheMJZ.InnerText)
-                                        Me.EpQHT.SearchQuery.Count = CStr(Me.mgR0fZ)
+                                        Me._totalAvailable = CLng(Me.zheMJZ.InnerText)
+                                        Me.EpQHT.SearchQuery.Count = CStr(Me._totalAvailable)
 
                                     Catch ex As Exception
                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SearchListItemCollector", "ProcessStandardSearchResult", "Processing count node list", ex.Message)
@@ -251,7 +251,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Dim result As New Pelvera.SharePoint.Remoting.Search.SearchRequestResult(path, title, created, modified, contentClass)
                                     ' Every hit carries the same total from TotalAvailable, not a
                                     ' per-hit count.
-                                    result.ItemCount = Me.mgR0fZ
+                                    result.ItemCount = Me._totalAvailable
                                     Me.EpQHT.OnCollect(result)
 
                                 Catch ex As Exception
@@ -279,12 +279,12 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     Else
                         ' A retry is pending, so nothing is parsed and aei is not set. aeh becomes
                         ' 10 on the third retry and 5 on the fifth.
-                        isMatch = Me.d3LyT = 3
+                        isMatch = Me._retryCount = 3
                         If isMatch Then
                             Me.aeh = 10
 
                         Else
-                            isMatch = Me.d3LyT = 5
+                            isMatch = Me._retryCount = 5
                             If isMatch Then
                                 Me.aeh = 5
                             End If
