@@ -54,7 +54,7 @@ Public Class SiteTreePagingTests
             Dim ann As FolderTreeNode = firstPage.Single(Function(n) n.Text = "OneDrive ann")
             ann.Expand()
             Assert.Contains("Documents", ann.Nodes.Cast(Of FolderTreeNode)().Where(Function(n) n.ddh = SPTreeNodeType.Library).Select(Function(n) n.Text))
-            Assert.False(manager.v98S9(host & "/personal/ann", ""))
+            Assert.False(manager.IsSiteCollectionAdmin(host & "/personal/ann", ""))
 
             tree.RefreshNodeChildren(firstPage.Single(Function(n) n.ddh = SPTreeNodeType.DownArrow))
             Dim secondPage As List(Of FolderTreeNode) = admin.Nodes.Cast(Of FolderTreeNode)().ToList()

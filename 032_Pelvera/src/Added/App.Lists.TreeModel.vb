@@ -274,17 +274,17 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             End Get
         End Property
 
-        Public Function HHoYt(ByVal url As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater, ByVal unused As Boolean) As SPWeb
+        Public Function ConnectWeb(ByVal url As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater, ByVal unused As Boolean) As SPWeb
             Return Connect(url, "", updater)
         End Function
 
-        Public Function ez1vg(ByVal url As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As SPWeb
+        Public Function ConnectWeb(ByVal url As String, ByVal updater As Pelvera.Windows.Application.UI.ProcessStatusUpdater) As SPWeb
             Return Connect(url, "", updater)
         End Function
 
         ''' <summary>Whether the user (the connected one when loginName is empty) is an administrator of the site
         ''' collection at url.</summary>
-        Public Function v98S9(ByVal url As String, ByVal loginName As String) As Boolean
+        Public Function IsSiteCollectionAdmin(ByVal url As String, ByVal loginName As String) As Boolean
             Using context As ClientContext = CSOM.CreateClient(url)
                 Dim user As User = If(String.IsNullOrEmpty(loginName), context.Web.CurrentUser, context.Web.EnsureUser(loginName))
                 context.Load(user)

@@ -108,7 +108,7 @@ Public Class SubAreaCollection
         Dim Info As AreaCollectResult = result
         ' Each child's site is looked up from the child's own address rather than copied from the
         ' owner.
-        Dim oSite As SharePointWeb = area.Session.LegacyCollector.HHoYt(Info.iyb, Nothing, False)
+        Dim oSite As SharePointWeb = area.Session.LegacyCollector.ConnectWeb(Info.iyb, Nothing, False)
         AddArea(New SubArea(area.Session, oSite, Info))
 
     End Sub

@@ -149,9 +149,9 @@ Namespace SiteManagement
                                         ' source and target lookups may go through different
                                         ' collectors.
                                         If sourceWeb.Version.jkm <= 1 Then
-                                            Src_obj = sourceWeb.oaEI1.LegacyCollector.HHoYt(linkUrl, Nothing, False)
+                                            Src_obj = sourceWeb.oaEI1.LegacyCollector.ConnectWeb(linkUrl, Nothing, False)
                                         Else
-                                            Src_obj = sourceWeb.oaEI1.ModernCollector.ez1vg(linkUrl, Nothing)
+                                            Src_obj = sourceWeb.oaEI1.ModernCollector.ConnectWeb(linkUrl, Nothing)
                                         End If
 
                                         If Not Src_obj Is Nothing Then
@@ -178,9 +178,9 @@ Namespace SiteManagement
                                                 Dim Dest_obj As SharePointWeb
 
                                                 If targetWeb.Version.jkm <= 1 Then
-                                                    Dest_obj = targetWeb.oaEI1.LegacyCollector.HHoYt(temppath1, Nothing, False)
+                                                    Dest_obj = targetWeb.oaEI1.LegacyCollector.ConnectWeb(temppath1, Nothing, False)
                                                 Else
-                                                    Dest_obj = targetWeb.oaEI1.ModernCollector.ez1vg(temppath1, Nothing)
+                                                    Dest_obj = targetWeb.oaEI1.ModernCollector.ConnectWeb(temppath1, Nothing)
                                                 End If
 
                                                 If Not Dest_obj Is Nothing Then

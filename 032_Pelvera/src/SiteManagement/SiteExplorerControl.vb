@@ -319,7 +319,7 @@ Public Class SiteExplorerControl
                     tNode.Nodes.Clear()
                 End If
 
-                web = RequestManager.LegacyCollector.HHoYt(tNode.ddi, Nothing, False)
+                web = RequestManager.LegacyCollector.ConnectWeb(tNode.ddi, Nothing, False)
                 CollectSubAreas(tNode, cancelToken)
                 CollectLists(tNode, web, cancelToken)
             Catch ee As Exception
@@ -353,9 +353,9 @@ Public Class SiteExplorerControl
                     ' Version values up to 1 use the legacy collector, and higher values use the
                     ' modern one.
                     If CInt(RequestManager.SharePointVersion) <= 1 Then
-                        web = RequestManager.LegacyCollector.HHoYt(tNode.ddi, Nothing, False)
+                        web = RequestManager.LegacyCollector.ConnectWeb(tNode.ddi, Nothing, False)
                     Else
-                        web = RequestManager.ModernCollector.ez1vg(tNode.ddi, Nothing)
+                        web = RequestManager.ModernCollector.ConnectWeb(tNode.ddi, Nothing)
                     End If
                 End If
 

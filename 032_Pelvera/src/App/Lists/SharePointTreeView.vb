@@ -617,7 +617,7 @@ Namespace App.Lists
                 Try
                     ' Areas are always opened through LegacyCollector, whatever SharePointVersion
                     ' is.
-                    web = RequestManager.LegacyCollector.HHoYt(node.ddi, Nothing, False)
+                    web = RequestManager.LegacyCollector.ConnectWeb(node.ddi, Nothing, False)
                     _progressTotal = 100
                     processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.foa() & node.ddi & ResourceStrings.λ())
                     _progressBase = 0
@@ -653,9 +653,9 @@ Namespace App.Lists
                     If _currentWeb IsNot Nothing AndAlso String.Equals(node.ddi.Trim().TrimEnd("/"c), _currentWeb.SiteUrl.Trim().TrimEnd("/"c), StringComparison.InvariantCultureIgnoreCase) Then
                         web = _currentWeb
                     ElseIf RequestManager.SharePointVersion <= 1 Then
-                        web = RequestManager.LegacyCollector.HHoYt(node.ddi, Nothing, False)
+                        web = RequestManager.LegacyCollector.ConnectWeb(node.ddi, Nothing, False)
                     Else
-                        web = RequestManager.ModernCollector.ez1vg(node.ddi, Nothing)
+                        web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
                     End If
                     If web IsNot Nothing Then
                         _progressTotal = 100
@@ -695,7 +695,7 @@ Namespace App.Lists
                 Dim web As SharePointWeb = Nothing
                 processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
                 Try
-                    web = RequestManager.ModernCollector.ez1vg(node.ddi, Nothing)
+                    web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
@@ -728,7 +728,7 @@ Namespace App.Lists
                 Dim web As SharePointWeb = Nothing
                 processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & parentNode.ddi & ResourceStrings.λ())
                 Try
-                    web = RequestManager.ModernCollector.ez1vg(parentNode.ddi, Nothing)
+                    web = RequestManager.ModernCollector.ConnectWeb(parentNode.ddi, Nothing)
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
@@ -758,7 +758,7 @@ Namespace App.Lists
                 processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.ezm() & node.ddi & ResourceStrings.λ())
                 Try
                     processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fno() & node.ddi & ResourceStrings.λ())
-                    web = RequestManager.ModernCollector.ez1vg(node.ddi, Nothing)
+                    web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
                     If web IsNot Nothing Then
                         _progressTotal = 100
                         _progressBase = 0
@@ -766,7 +766,7 @@ Namespace App.Lists
                         _progressBase = 10
                         Dim adminAdded As Boolean = False
                         processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.ddi & ResourceStrings.λ())
-                        If Not RequestManager.ModernCollector.v98S9(node.ddi, "") Then
+                        If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
                             adminAdded = True
                             processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.ddi & ResourceStrings.λ())
                             ' The paired call takes the parent node's ddi with the site's ddi; the
@@ -822,9 +822,9 @@ Namespace App.Lists
                             ' Same version split as LoadWeb: above 1 uses ModernCollector,
                             ' otherwise LegacyCollector.
                             If RequestManager.SharePointVersion > 1 Then
-                                web = RequestManager.ModernCollector.ez1vg(node.ddi, Nothing)
+                                web = RequestManager.ModernCollector.ConnectWeb(node.ddi, Nothing)
                             Else
-                                web = RequestManager.LegacyCollector.HHoYt(node.ddi, Nothing, False)
+                                web = RequestManager.LegacyCollector.ConnectWeb(node.ddi, Nothing, False)
                             End If
                             If web IsNot Nothing Then
                                 _viewDefinition = web.Version
@@ -921,7 +921,7 @@ Namespace App.Lists
                                     ClearNodes(node)
                                     adminAdded = False
                                     processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fnd() & node.ddi & ResourceStrings.λ())
-                                    If Not RequestManager.ModernCollector.v98S9(node.ddi, "") Then
+                                    If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
                                         processStatusUpdater.OnProcessStatusUpdate(ResourceStrings.fne() & node.ddi & ResourceStrings.λ())
                                         ' Here the pair takes AdminCenterUrl and k8AGo, as in
                                         ' LoadNode, not the parent's ddi used for personal sites.
@@ -1002,11 +1002,11 @@ Namespace App.Lists
                             If Not String.IsNullOrEmpty(adminUrl) Then
                                 credentials = CType(RequestManager.Credentials, System.Net.NetworkCredential)
                                 adminAdded = False
-                                ' When v98S9 returns False, SEgRPZ is called with True before the
+                                ' When IsSiteCollectionAdmin returns False, SEgRPZ is called with True before the
                                 ' load and with False after it; adminAdded keeps the second call
                                 ' tied to the first. ShowNodeInDetailView and LoadPersonalSite use
                                 ' the same pairing.
-                                If Not RequestManager.ModernCollector.v98S9(node.ddi, "") Then
+                                If Not RequestManager.ModernCollector.IsSiteCollectionAdmin(node.ddi, "") Then
                                     adminAdded = True
                                     RequestManager.ModernCollector.SEgRPZ(adminUrl, node.k8AGo, True)
                                 End If

@@ -39,7 +39,7 @@ Namespace Pelvera.SharePoint.Remoting
                     ' A parent shorter than the top root URL would lie above the site collection,
                     ' so the top root web gets no parent here and _loadedParentWeb stays unchanged.
                     If ((parentUrl.Length >= Me.TopRoot.Url.Length)) Then
-                        _loadedParentWeb = Me.RequestManager.CSOM.ez1vg(parentUrl)
+                        _loadedParentWeb = Me.RequestManager.CSOM.ConnectWeb(parentUrl)
                     End If
                 Else
                     parentUrl = Me.Url.Remove(Me.Url.LastIndexOfAny("/"))

@@ -181,7 +181,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return GetWeb(url)
         End Function
 
-        Friend Function ez1vg(ByVal url As String) As SPWeb
+        Friend Function ConnectWeb(ByVal url As String) As SPWeb
             Return GetWebWithUrl(url)
         End Function
 
