@@ -9,22 +9,22 @@ Namespace Pelvera.SharePoint.Remoting
     Partial Public Class SPField
 
         Friend Sub New(ByVal source As SPField)
-            aqj()
+            InitializeMembers()
             m_ParentWeb = source.m_ParentWeb
             m_ParentList = source.m_ParentList
             m_ContainingList = source.m_ContainingList
             m_FieldNode = source.m_FieldNode
             m_ListNode = source.m_ListNode
-            JCBgP(source.m_FieldNode)
+            LoadFieldNode(source.m_FieldNode)
         End Sub
 
-        Private Sub aqj()
+        Private Sub InitializeMembers()
             ResetMembersOfSPField()
             m_Choices = New System.Collections.Specialized.StringCollection()
         End Sub
 
         ''' <summary>Reads the field's properties from its schema node (a Field element).</summary>
-        Private Sub JCBgP(ByVal fieldNode As XmlElement)
+        Private Sub LoadFieldNode(ByVal fieldNode As XmlElement)
             If fieldNode Is Nothing Then Return
             m_FieldNode = fieldNode
             m_Title = fieldNode.GetAttribute("DisplayName")
@@ -78,14 +78,14 @@ Namespace Pelvera.SharePoint.Remoting
         End Function
 
         Private Sub UpdateFieldInfoOnFieldNodeModification(ByVal fieldNode As XmlElement)
-            JCBgP(fieldNode)
+            LoadFieldNode(fieldNode)
         End Sub
 
-        Private Function aqq() As Boolean
+        Private Function IsLookupCacheRequired() As Boolean
             Return DoesLookupCacheRequiredForCurrenContext()
         End Function
 
-        Private Function aqr() As Boolean
+        Private Function IsReferenceCacheRequired() As Boolean
             Return DoesReferenceCacheRequiredForCurrenContext()
         End Function
 
@@ -135,7 +135,7 @@ Namespace Pelvera.SharePoint.Remoting
             Return String.Empty
         End Function
 
-        Friend Function aqp(ByVal value As String, ByRef userId As String, ByRef userName As String) As String
+        Friend Function ResolveUserMetadata(ByVal value As String, ByRef userId As String, ByRef userName As String) As String
             Return GetUserMetadata(value, userId, userName)
         End Function
 

@@ -89,24 +89,24 @@ Partial Public Class SPField
     ''' RequestManager and AllowTaxonomyFillInChoice, throw, and the caching checks report False.
     ''' </summary>
     Friend Sub New(ByVal web As SPWeb, ByVal fieldElement As XmlElement)
-        aqj()
+        InitializeMembers()
         m_ParentWeb = web
         m_FieldNode = fieldElement
         m_ListNode = Nothing
-        JCBgP(fieldElement)
+        LoadFieldNode(fieldElement)
     End Sub
 
     ''' <summary>
     ''' list must not be Nothing, because ParentWeb is read from it before the node is parsed.
     ''' </summary>
     Friend Sub New(ByVal list As SPList, ByVal fieldElement As XmlElement, ByVal listElement As XmlElement)
-        aqj()
+        InitializeMembers()
         m_ParentList = list
         m_ContainingList = list
         m_ParentWeb = m_ParentList.ParentWeb
         m_FieldNode = fieldElement
         m_ListNode = listElement
-        JCBgP(fieldElement)
+        LoadFieldNode(fieldElement)
     End Sub
 
     Public ReadOnly Property RequestManager() As HttpRequestManager Implements IRemoteObject.RequestManager
@@ -693,11 +693,11 @@ Partial Public Class SPField
                                         ' throttling limit. For example, 6,000 items with a limit
                                         ' of 5,000 qualifies, but exactly 5,000 items, or an
                                         ' indexed show field, does not. Even then the answer comes
-                                        ' from aqq(), so meeting the threshold does not by itself
+                                        ' from IsLookupCacheRequired(), so meeting the threshold does not by itself
                                         ' force caching.
                                         If targetFieldIndexStatus = False AndAlso totalItemCount > maxItemsPerThrottledOperation Then
                                             m_LookupCachingEvaluated = True
-                                            m_LookupCachingRequired = aqq()
+                                            m_LookupCachingRequired = IsLookupCacheRequired()
                                             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPField", "IsLookupCachingRequired", m_LookupCachingRequired, Title, LookupListGuid, LookupShowField, targetFieldTitle, targetFieldIndexStatus, totalItemCount, maxItemsPerThrottledOperation)
                                         Else
                                             m_LookupCachingEvaluated = True
@@ -749,7 +749,7 @@ Partial Public Class SPField
                     ' lookup check instead tests the show field of the target list.
                     If Indexed = False AndAlso totalItemCount > maxItemsPerThrottledOperation Then
                         m_ReferenceCachingEvaluated = True
-                        m_ReferenceCachingRequired = aqr()
+                        m_ReferenceCachingRequired = IsReferenceCacheRequired()
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SPField", "IsReferenceCachingRequired", m_ReferenceCachingRequired, Title, Indexed, totalItemCount, maxItemsPerThrottledOperation)
                     Else
                         m_ReferenceCachingEvaluated = True

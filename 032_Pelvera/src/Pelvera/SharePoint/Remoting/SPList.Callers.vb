@@ -17,7 +17,7 @@ Namespace Pelvera.SharePoint.Remoting
         End Function
 
         ''' <summary>Loads the list's properties and fields from its list XML.</summary>
-        Private Sub JCBgP(ByVal listXml As XmlElement)
+        Private Sub LoadListXml(ByVal listXml As XmlElement)
             If listXml Is Nothing Then Return
             Me.m_listXml = listXml
             Integer.TryParse(ListAttribute(listXml, "BaseType"), Me.m_baseType)

@@ -114,7 +114,7 @@ Partial Public Class SPList
         InitializeFieldsPerCall()
         Me.m_parentWeb = web
         Me.m_listXml = listXml
-        Me.JCBgP(listXml)
+        Me.LoadListXml(listXml)
     End Sub
     ''' <summary>
     ''' Builds the list from a CSOM list. This is the only constructor that stores the CSOM list and
@@ -178,7 +178,7 @@ Partial Public Class SPList
             If m_fields Is Nothing Then
                 If ParentWeb.RequestManager.VersionFamily < SPVersionFamily.SharePoint2010 Then
                     Dim xml As XmlElement = ParentWeb.RequestManager.Soap.CollectFieldWithListId(Me.ParentWeb.Url, Me.ID, Me.Title, False)
-                    JCBgP(xml)
+                    LoadListXml(xml)
                 Else
                     Dim listFieldXml As XmlElement = CType(ParentWeb.RequestManager.CSOM.CollectListFieldInformation(ParentWeb, ID.ToString()), XmlElement)
                     LoadFields(listFieldXml)
@@ -932,7 +932,7 @@ Partial Public Class SPList
             If ParentWeb.Version.Family = SPVersionFamily.SharePoint2007 Then
                 ParentWeb.RequestManager.Soap.UpdateContentDatabase()
                 Dim xml As XmlElement = ParentWeb.RequestManager.Soap.CollectFieldWithListId(Me.ParentWeb.Url, Me.ID, Me.Title, False)
-                JCBgP(xml)
+                LoadListXml(xml)
             End If
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPList", "ResetFieldCollection", ex.Message)
@@ -1314,7 +1314,7 @@ Partial Public Class SPList
             If m_fields IsNot Nothing Then
                 m_fields.Clear()
                 Dim listxml As XmlElement = ParentWeb.RequestManager.Soap.CollectFieldWithListId(Me.ParentWeb.Url, Me.ID, Me.Title, False)
-                JCBgP(listxml)
+                LoadListXml(listxml)
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPList", "Reload", "Library is reloaded afresh successfully")
             End If
         Catch ex As Exception
@@ -1469,7 +1469,7 @@ Partial Public Class SPList
             If m_pendingUpdates.Count > 0 Then
                 Dim listXml As XmlNode = RequestManager.Soap().UpdateListProperties(ParentWeb.Url, ID.ToString(), m_pendingUpdates)
                 If listXml IsNot Nothing Then
-                    JCBgP(CType(listXml, XmlElement))
+                    LoadListXml(CType(listXml, XmlElement))
                 End If
 
                 m_pendingUpdates.Clear()

@@ -1232,7 +1232,7 @@ Namespace Pelvera.SharePoint.Remoting
                         userName = ""
                         ' A userId still "-1" after this call counts as not found. A found user is
                         ' stored as "id;#name".
-                        errMessage = field.aqp(value.Trim(), userId, userName)
+                        errMessage = field.ResolveUserMetadata(value.Trim(), userId, userName)
                         If userId <> "-1" Then
                             value = userId + ";#" + userName
                         Else
@@ -1266,13 +1266,13 @@ Namespace Pelvera.SharePoint.Remoting
                         ' The result joins "id;#name" pairs with ";#" and has no leading or
                         ' trailing ";#", e.g. "4;#A;#9;#B". This differs from the LookupMulti
                         ' format. Unresolved users are left out, and only the text returned by
-                        ' field.aqp is reported for them.
+                        ' field.ResolveUserMetadata is reported for them.
                         For Each term As [String] In rpcSplit
                             userId = "-1"
                             userName = ""
 
                             If term.Trim() <> [String].Empty Then
-                                errMessage += field.aqp(term.Trim(), userId, userName)
+                                errMessage += field.ResolveUserMetadata(term.Trim(), userId, userName)
                                 If errMessage <> [String].Empty AndAlso Not errMessage.EndsWith(ControlChars.Lf) Then
                                     errMessage += ControlChars.Lf
                                 End If
