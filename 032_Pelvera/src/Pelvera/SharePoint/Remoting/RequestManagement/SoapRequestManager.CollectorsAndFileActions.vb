@@ -14,7 +14,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 #Region "Implementation of Collector"
 
 #If False Then ' repeat of the declaration in SoapRequestManager.WebsAndAreas/.ViewsItemsAndFileVersions
-        Private zv As HttpRequestManager
+        Private _manager As HttpRequestManager
 #End If
 
 #If False Then ' repeat of the declaration in SoapRequestManager.WebsAndAreas/.ViewsItemsAndFileVersions
@@ -147,7 +147,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 lists.Url = HttpRequestManager.GetManagementUrl(
                     webUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
-                Me.zv.AssociateCredentialConfiguration(lists, webUrl)
+                Me._manager.AssociateCredentialConfiguration(lists, webUrl)
 
                 results = CType(lists.GetVersionCollection(listID.ToString(), CStr(itemID), viewFields),
                                 System.Xml.XmlElement)
@@ -188,8 +188,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 lists.Url = HttpRequestManager.GetManagementUrl(
                     web.Url, HttpRequestManager.SPWebServiceManagementName.List)
-                lists.Credentials = Me.zv.Credentials
-                Me.zv.AssociateCredentialConfiguration(lists, web.Url)
+                lists.Credentials = Me._manager.Credentials
+                Me._manager.AssociateCredentialConfiguration(lists, web.Url)
 
                 Dim results As XmlElement = CType(lists.GetListContentTypes(listName, "0x1"),
                     System.Xml.XmlElement)
@@ -252,8 +252,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 webs.Url = HttpRequestManager.GetManagementUrl(
                     web.Url, HttpRequestManager.SPWebServiceManagementName.Web)
-                webs.Credentials = Me.zv.Credentials
-                Me.zv.AssociateCredentialConfiguration(webs, web.Url)
+                webs.Credentials = Me._manager.Credentials
+                Me._manager.AssociateCredentialConfiguration(webs, web.Url)
 
                 Dim results As XmlElement = CType(webs.GetContentTypes(), System.Xml.XmlElement)
                 ' ctXml is replaced only after GetContentTypes succeeds. If that call throws, the
@@ -321,7 +321,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 lists.Url = HttpRequestManager.GetManagementUrl(
                     webUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
-                Me.zv.AssociateCredentialConfiguration(lists, webUrl)
+                Me._manager.AssociateCredentialConfiguration(lists, webUrl)
 
                 Dim checkinfileurl As String = String.Empty
 
@@ -366,7 +366,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 lists.Url = HttpRequestManager.GetManagementUrl(
                     webUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
-                Me.zv.AssociateCredentialConfiguration(lists, webUrl)
+                Me._manager.AssociateCredentialConfiguration(lists, webUrl)
 
                 Dim checkoutfileUrl As String = String.Empty
 
@@ -411,7 +411,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 lists.Url = HttpRequestManager.GetManagementUrl(
                     webUrl, HttpRequestManager.SPWebServiceManagementName.List)
                 lists.Credentials = Credentials
-                Me.zv.AssociateCredentialConfiguration(lists, webUrl)
+                Me._manager.AssociateCredentialConfiguration(lists, webUrl)
 
                 Dim undoCheckoutfileUrl As String = String.Empty
 
@@ -475,7 +475,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 web.Url = HttpRequestManager.GetManagementUrl(
                     webUrl, HttpRequestManager.SPWebServiceManagementName.Web)
                 web.Credentials = Credentials
-                Me.zv.AssociateCredentialConfiguration(web, webUrl)
+                Me._manager.AssociateCredentialConfiguration(web, webUrl)
 
                 result = CType(web.GetColumns(), System.Xml.XmlElement)
             Catch soapEx As SoapException
@@ -508,8 +508,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 lists.Url = HttpRequestManager.GetManagementUrl(
                     webUrl, HttpRequestManager.SPWebServiceManagementName.List)
-                lists.Credentials = Me.zv.Credentials
-                Me.zv.AssociateCredentialConfiguration(lists, webUrl)
+                lists.Credentials = Me._manager.Credentials
+                Me._manager.AssociateCredentialConfiguration(lists, webUrl)
 
                 Dim propertiesToUpdate As New XmlDocument()
                 Dim x As XmlNode = propertiesToUpdate.CreateNode(XmlNodeType.Element, "List", "")
@@ -551,8 +551,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 lists.Url = HttpRequestManager.GetManagementUrl(
                     weburl, HttpRequestManager.SPWebServiceManagementName.List)
-                lists.Credentials = Me.zv.Credentials
-                Me.zv.AssociateCredentialConfiguration(lists, weburl)
+                lists.Credentials = Me._manager.Credentials
+                Me._manager.AssociateCredentialConfiguration(lists, weburl)
 
                 ' propertiesToChange is spliced in as raw markup and must be a well-formed
                 ' fragment. Only SoapException is caught below, so an XmlException from LoadXml

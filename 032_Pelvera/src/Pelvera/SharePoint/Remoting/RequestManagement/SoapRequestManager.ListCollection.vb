@@ -27,7 +27,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 webService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.Web)
                 webService.Credentials = Credentials
 
-                zv.AssociateCredentialConfiguration(webService, request.Url)
+                _manager.AssociateCredentialConfiguration(webService, request.Url)
                 webNodes = webService.GetWebCollection()
                 If Not (webNodes Is Nothing) Then
 
@@ -107,7 +107,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 listService = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
                 listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 listService.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(listService, request.Url)
+                _manager.AssociateCredentialConfiguration(listService, request.Url)
                 listCollection = listService.GetListCollection()
 
                 Dim title, listId, rootFolderUrl, webUrl As String
@@ -153,7 +153,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Try
                             ' This is checked before each list, so lists already reported stay
                             ' reported and the stop is logged once.
-                            If (zv.CancelRequested) Then
+                            If (_manager.CancelRequested) Then
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
                                     "CollectList", _
                                     "User canceled the list enumeration process")
@@ -295,7 +295,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 listService = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
                 listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 listService.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(listService, request.Url)
+                _manager.AssociateCredentialConfiguration(listService, request.Url)
                 listCollection = listService.GetListCollection()
 
                 Dim listId, rootFolderUrl, title, webUrl As String
@@ -338,7 +338,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Else
                     For Each listNode As System.Xml.XmlNode In listCollection
                         Try
-                            If (zv.CancelRequested) Then
+                            If (_manager.CancelRequested) Then
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
                                     "CollectList", _
                                     "User canceled the list enumeration process")
@@ -449,7 +449,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 listService = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
                 listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 listService.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(listService, request.Url)
+                _manager.AssociateCredentialConfiguration(listService, request.Url)
 
                 Dim namespaceManager As New XmlNamespaceManager(New NameTable())
                 ' The collection's elements are in this namespace and XPath 1.0 has no default

@@ -28,7 +28,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             If versionFamily >= SPVersionFamily.SharePoint2010 Then
 
                 Dim context As ClientContext = _
-                    Me.zv.CreateClientContext(request.Url)
+                    Me._manager.CreateClientContext(request.Url)
 
                 Try
                     ' This Try has no Catch, so a failure loading the list or its views reaches
@@ -101,7 +101,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                     viewService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.View)
                     viewService.Credentials = Credentials
-                    Me.zv.AssociateCredentialConfiguration(viewService, request.Url)
+                    Me._manager.AssociateCredentialConfiguration(viewService, request.Url)
                     viewCollectionNode = viewService.GetViewCollection(request.ListGuid.ToString())
 
                     If extendedResult Then
@@ -160,11 +160,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Optional ByVal extendedResult As Boolean = False)
             Dim collector As ListItemCollector = Nothing
             Try
-                collector = New ListItemCollector(Me.zv, request, includeDetails, Nothing)
+                collector = New ListItemCollector(Me._manager, request, includeDetails, Nothing)
                 Me._currentCollector = collector
                 ' A pending cancel skips collection, but the collector is still disposed or kept
                 ' as below.
-                If Not Me.zv.CancelRequested Then
+                If Not Me._manager.CancelRequested Then
                     collector.Collect()
                 End If
             Catch ex As Exception
@@ -200,10 +200,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ' One n instance is created on first use and reused by every shared collection.
                 ' Only the per-call collector is disposed.
                 If Me.zs Is Nothing Then
-                    Me.zs = New ListItemCollectorCache(Me.zv)
+                    Me.zs = New ListItemCollectorCache(Me._manager)
                 End If
-                collector = New ListItemCollector(Me.zv, request, True, Me.zs)
-                If Not Me.zv.CancelRequested Then
+                collector = New ListItemCollector(Me._manager, request, True, Me.zs)
+                If Not Me._manager.CancelRequested Then
                     collector.Collect()
                 End If
             Catch ex As Exception
@@ -246,7 +246,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 versionService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Version)
                 versionService.Credentials = Me.Credentials
-                Me.zv.AssociateCredentialConfiguration(versionService, webUrl)
+                Me._manager.AssociateCredentialConfiguration(versionService, webUrl)
                 versionsElement = versionService.GetVersions(fileUrl)
             Catch ex As SoapException
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFileVersions", ex.Message, ex.Detail.InnerText, webUrl, fileUrl)
@@ -294,7 +294,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 versionService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.Version)
                 versionService.Credentials = Credentials
-                Me.zv.AssociateCredentialConfiguration(versionService, request.Url)
+                Me._manager.AssociateCredentialConfiguration(versionService, request.Url)
                 versionsElement = versionService.GetVersions(request.RelativeUrl)
             Catch ex As SoapException
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFileVersions", ex.Message, ex.Detail.InnerText, _

@@ -18,7 +18,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Friend _cachedListId As Guid = Guid.Empty
         Friend _cachedListTime As DateTime = Date.Now
         Private _credentials As System.Net.ICredentials
-        Private zv As HttpRequestManager
+        Private _manager As HttpRequestManager
         Private _suspendedCollectors As New Dictionary(Of Guid, ListItemCollector)
         Private zy As Integer = 0
         Private zz As Integer = 0
@@ -45,7 +45,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 service = New UserGroupManagement.UserGroup
                 service.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 service.Credentials = Me.Credentials
-                Me.zv.AssociateCredentialConfiguration(service, request.Url)
+                Me._manager.AssociateCredentialConfiguration(service, request.Url)
 
                 ' Group lists the site's users, plus its groups and their users when includeGroups
                 ' is set. Role lists the users of the named role, plus its groups when
@@ -144,7 +144,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 service = New PeopleManagement.People
                 service.Url = HttpRequestManager.GetManagementUrl(CType(request, IRequest).Url, HttpRequestManager.SPWebServiceManagementName.People)
                 service.Credentials = Me.Credentials
-                Me.zv.AssociateCredentialConfiguration(service, CType(request, IRequest).Url)
+                Me._manager.AssociateCredentialConfiguration(service, CType(request, IRequest).Url)
                 principals = service.SearchPrincipals(request.SearchText, request.MaxSearchResult, request.PrincipalType)
                 ' Every result receives the same value, the size of the whole result set. For
                 ' example, three principals are each dispatched carrying 3.
@@ -170,8 +170,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' this manager.
         ''' </summary>
         Friend Sub New(ByVal manager As HttpRequestManager)
-            Me.zv = manager
-            Me._credentials = zv.Credentials
+            Me._manager = manager
+            Me._credentials = _manager.Credentials
             ' The other SoapRequestManager files read the same manager and credentials under
             ' these names.
             Me._httpRequestManager = manager
@@ -191,7 +191,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 webs = New Pelvera.SharePoint.Remoting.WebManagement.Webs
                 webs.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Web)
                 webs.Credentials = Me.Credentials
-                Me.zv.AssociateCredentialConfiguration(webs, webUrl)
+                Me._manager.AssociateCredentialConfiguration(webs, webUrl)
                 ' "." asks for the web at the service URL itself.
                 webNode = webs.GetWeb(".")
             Catch soapEx As SoapException
@@ -207,7 +207,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End If
             End Try
             If version IsNot Nothing Then
-                Return New SPWeb(webNode, version, Me.zv)
+                Return New SPWeb(webNode, version, Me._manager)
             Else
 
             End If
@@ -224,7 +224,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             connectMessage = ""
             type = RemoteObjectType.Unknown
             Try
-                web = Me.zv.Connect(url, connectMessage, Nothing)
+                web = Me._manager.Connect(url, connectMessage, Nothing)
                 ' The object is treated as the web itself unless both the connected web's URL
                 ' differs from the requested one (ignoring case) and Connect set a message. An
                 ' empty message alone is enough to return the web, even when the URLs differ.
@@ -307,7 +307,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 service = New Pelvera.SharePoint.Remoting.AreaManagement.AreaService
                 service.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Area)
                 service.Credentials = Me.Credentials
-                Me.zv.AssociateCredentialConfiguration(service, webUrl)
+                Me._manager.AssociateCredentialConfiguration(service, webUrl)
                 homeAreaID = service.GetHomeAreaID()
             Catch ex As Exception
                 homeAreaID = Guid.Empty
@@ -335,8 +335,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Dim strWebUrl As String = String.Empty
             Dim strRelativeWebUrl As String = String.Empty
             Try
-                strTopSiteUrl = SPSite.GetTopSiteUrl(areaUrl, zv)
-                strWebUrl = SPSite.GetWebUrl(areaUrl, Me.zv)
+                strTopSiteUrl = SPSite.GetTopSiteUrl(areaUrl, _manager)
+                strWebUrl = SPSite.GetWebUrl(areaUrl, Me._manager)
                 ' The web URL's tail beyond the top site URL is the relative part. For example, a
                 ' top site URL of 20 characters and a web URL of 31 leave the last 11, such as
                 ' "/news/local". When the web is the top site itself, the relative URL stays
@@ -349,7 +349,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     service = New Pelvera.SharePoint.Remoting.AreaManagement.AreaService
                     service.Url = HttpRequestManager.GetManagementUrl(strWebUrl, HttpRequestManager.SPWebServiceManagementName.Area)
                     service.Credentials = Me.Credentials
-                    Me.zv.AssociateCredentialConfiguration(service, strWebUrl)
+                    Me._manager.AssociateCredentialConfiguration(service, strWebUrl)
                     areaID = Me.FetchAreaId(service, homeAreaID, strRelativeWebUrl)
                 End If
             Catch ex As Exception
@@ -372,7 +372,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     service = New Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData
                     service.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.SiteData)
                     service.Credentials = Me.Credentials
-                    Me.zv.AssociateCredentialConfiguration(service, webUrl)
+                    Me._manager.AssociateCredentialConfiguration(service, webUrl)
                     ' GetWeb fills webmetadata through its ByRef first argument. Passing Nothing
                     ' for the other outputs discards them.
                     service.GetWeb(webmetadata, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
@@ -401,7 +401,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     service = New Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData
                     service.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.SiteData)
                     service.Credentials = Me.Credentials
-                    Me.zv.AssociateCredentialConfiguration(service, webUrl)
+                    Me._manager.AssociateCredentialConfiguration(service, webUrl)
                     ' GetList fills listmetadata by reference. Any failure returns Nothing and is
                     ' only logged.
                     service.GetList(listName, listmetadata, Nothing)
@@ -432,7 +432,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     service = New Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData
                     service.Url = HttpRequestManager.GetManagementUrl(siteURL, HttpRequestManager.SPWebServiceManagementName.SiteData)
                     service.Credentials = Me.Credentials
-                    Me.zv.AssociateCredentialConfiguration(service, siteURL)
+                    Me._manager.AssociateCredentialConfiguration(service, siteURL)
                     service.GetSiteAndWeb(fileUrl, siteURL, webURL)
                 Catch ex As Exception
                     Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetWebUrlFromUrl", ex.Message)
@@ -456,8 +456,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 service = New Pelvera.SharePoint.Remoting.AreaManagement.AreaService
                 service.Url = HttpRequestManager.GetManagementUrl(CType(request, IRequest).Url, HttpRequestManager.SPWebServiceManagementName.Area)
                 service.Credentials = Me.Credentials
-                Me.zv.AssociateCredentialConfiguration(service, CType(request, IRequest).Url)
-                Dim topSiteUrl As String = SPSite.GetTopSiteUrl(CType(request, IRequest).Url, Me.zv)
+                Me._manager.AssociateCredentialConfiguration(service, CType(request, IRequest).Url)
+                Dim topSiteUrl As String = SPSite.GetTopSiteUrl(CType(request, IRequest).Url, Me._manager)
                 If request.AreaGuid.Equals(Guid.Empty) = False Then
                     Dim subAreas As Guid() = service.GetSubAreas(request.AreaGuid)
 
@@ -490,7 +490,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 service = New Pelvera.SharePoint.Remoting.WebManagement.Webs
                 service.Url = HttpRequestManager.GetManagementUrl(CType(request, IRequest).Url, HttpRequestManager.SPWebServiceManagementName.Web)
                 service.Credentials = Me.Credentials
-                Me.zv.AssociateCredentialConfiguration(service, CType(request, IRequest).Url)
+                Me._manager.AssociateCredentialConfiguration(service, CType(request, IRequest).Url)
                 webCollection = service.GetWebCollection()
                 If webCollection Is Nothing = False Then
                     For Each webNode As System.Xml.XmlNode In webCollection

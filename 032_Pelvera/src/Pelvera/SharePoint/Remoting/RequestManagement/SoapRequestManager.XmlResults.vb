@@ -22,7 +22,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 userGroupService = New Pelvera.SharePoint.Remoting.UserGroupManagement.UserGroup()
                 userGroupService.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.UserGroup)
                 userGroupService.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(userGroupService, url)
+                _manager.AssociateCredentialConfiguration(userGroupService, url)
                 Dim xmlResult As XmlNode = userGroupService.GetRoleCollectionFromWeb()
                 Dim outerNode As XmlNode = xmlResult.FirstChild
 
@@ -43,7 +43,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 permissionService.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.Permission)
                 permissionService.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(permissionService, url)
+                _manager.AssociateCredentialConfiguration(permissionService, url)
 
                 ' For a portal subsite the permissions come from web.PermissionXMlDocument rather
                 ' than the Permissions service.
@@ -135,7 +135,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 obj = New Pelvera.SharePoint.Remoting.ViewManagement.Views()
                 obj.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.View)
                 obj.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(obj, url)
+                _manager.AssociateCredentialConfiguration(obj, url)
                 lresult = obj.GetView(listId.ToString, viewId.ToString)
             Catch exs As SoapException
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "GetViewXmlResult", exs.Message, exs.Detail.InnerText, url, listId, viewId)
@@ -171,7 +171,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 obj = New Pelvera.SharePoint.Remoting.CopyManagement.Copy()
                 obj.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.Copy)
                 obj.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(obj, url)
+                _manager.AssociateCredentialConfiguration(obj, url)
 
                 resultInt = obj.GetItem(itemUrl, fldInfoAry, Nothing)
                 If resultInt = 0 Then
@@ -224,8 +224,8 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Try
                 _lObj = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
                 _lObj.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.List)
-                _lObj.Credentials = Me.zv.Credentials
-                zv.AssociateCredentialConfiguration(_lObj, url)
+                _lObj.Credentials = Me._manager.Credentials
+                _manager.AssociateCredentialConfiguration(_lObj, url)
                 Dim xDoc As New XmlDocument()
                 fieldsnode = xDoc.CreateNode(XmlNodeType.Element, "Query", "")
                 viewFieldNode = xDoc.CreateNode(XmlNodeType.Element, "ViewFields", "")
@@ -306,7 +306,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 _lObj = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
                 _lObj.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.List)
                 _lObj.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(_lObj, url)
+                _manager.AssociateCredentialConfiguration(_lObj, url)
 
                 Try
                     listResult = _lObj.GetList(listId.ToString)
@@ -457,7 +457,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 _siteData = New Pelvera.SharePoint.Remoting.SiteDataManagement.SiteData()
                 _siteData.Url = HttpRequestManager.GetManagementUrl(url, HttpRequestManager.SPWebServiceManagementName.SiteData)
                 _siteData.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(_siteData, url)
+                _manager.AssociateCredentialConfiguration(_siteData, url)
                 Dim strweb As String
                 Dim strList As String
                 ' Only listId and itemId are passed back; the web and list segments are discarded.
