@@ -816,7 +816,7 @@ Namespace Pelvera.SharePoint.Remoting
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPListItem", "Delete-Soap", response.FirstChild("ErrorText").InnerText)
                 End If
             Else
-                If Me.ParentWeb.RequestManager.CSOM.eu(Me.ParentWeb, Me.ID, Me.ParentFolder.ListGuid) Then
+                If Me.ParentWeb.RequestManager.CSOM.RemoveItem(Me.ParentWeb, Me.ID, Me.ParentFolder.ListGuid) Then
                     Me._status = RequestManagement.RemoteObjectStatus.NotVerified
                     Me._exists = False
                     Return True
@@ -1429,14 +1429,14 @@ check_loop:
         End Property
 
         ''' <summary>
-        ''' Calls CSOM.D6iQo only when turnOffListVersioning is set and the web has a request
+        ''' Calls CSOM.TurnOffVersioning only when turnOffListVersioning is set and the web has a request
         ''' executor handle. Otherwise it reports success without a server call.
         ''' </summary>
         Public Function BeginAttachmentPreperation(ByVal turnOffListVersioning As Boolean) As Boolean
             Dim result As Boolean = False
 
             If (turnOffListVersioning AndAlso Me.ContainingList.ParentWeb.IsRequestExecutorHandleAvailable) Then
-                result = Me.ParentWeb.RequestManager.CSOM.D6iQo(Me.ParentWeb, Me.ContainingList)
+                result = Me.ParentWeb.RequestManager.CSOM.TurnOffVersioning(Me.ParentWeb, Me.ContainingList)
             Else
                 result = True
             End If
@@ -1445,14 +1445,14 @@ check_loop:
         End Function
 
         ''' <summary>
-        ''' Calls CSOM.ez whenever the handle is available, whether or not
+        ''' Calls CSOM.TurnOnVersioning whenever the handle is available, whether or not
         ''' BeginAttachmentPreperation made a call. Without the handle it returns True.
         ''' </summary>
         Public Function EndAttachmentPreperation() As Boolean
             Dim result As Boolean = True
 
             If (Me.ContainingList.ParentWeb.IsRequestExecutorHandleAvailable) Then
-                Return Me.ParentWeb.RequestManager.CSOM.ez(Me.ParentWeb, Me.ContainingList)
+                Return Me.ParentWeb.RequestManager.CSOM.TurnOnVersioning(Me.ParentWeb, Me.ContainingList)
             Else
                 Return result
             End If
@@ -1466,7 +1466,7 @@ check_loop:
 
 
             If (turnOffListVersioning AndAlso Me.ParentWeb.IsRequestExecutorHandleAvailable) Then
-                Return Me.ParentWeb.RequestManager.CSOM.D6iQo(Me.ParentWeb, Me.ContainingList)
+                Return Me.ParentWeb.RequestManager.CSOM.TurnOffVersioning(Me.ParentWeb, Me.ContainingList)
             Else
                 '"UpdateMetaDataProperty not implemented for older version of SharePoint."
             End If
@@ -1489,7 +1489,7 @@ check_loop:
                 culture = New System.Globalization.CultureInfo(Me.ContainingList.Locale, False)
                 ' Exists contacts the server before the ID is checked.
                 If Me.Exists AndAlso Me.ID > 0 Then
-                    Return Me.ParentWeb.RequestManager.CSOM.D9k1V(Me.ParentWeb, Me.ContainingList, Me.ID, _metadata, _dateTimeKinds, _versionString)
+                    Return Me.ParentWeb.RequestManager.CSOM.UpdateItemValues(Me.ParentWeb, Me.ContainingList, Me.ID, _metadata, _dateTimeKinds, _versionString)
                 Else
                     Dim parentUrl As String = String.Empty
                     ' The new item goes into the list root when the parent folder is the list's
@@ -1504,7 +1504,7 @@ check_loop:
                     Dim newItemUrl As String = String.Empty
                     ' The "Title" metadata entry is passed on its own; it is Nothing when no Title
                     ' was set.
-                    result = Me.ParentWeb.RequestManager.CSOM.ew(Me.ParentWeb, Me.ContainingList, Me._metadata.Item("Title"), parentUrl, Me._metadata, _dateTimeKinds, Me._id, newItemUrl, Me._title, Me._versionString)
+                    result = Me.ParentWeb.RequestManager.CSOM.EditItemFile(Me.ParentWeb, Me.ContainingList, Me._metadata.Item("Title"), parentUrl, Me._metadata, _dateTimeKinds, Me._id, newItemUrl, Me._title, Me._versionString)
                     ' Rebinds this object to the new item's URL and reloads its state. The item
                     ' counts as existing only when a positive ID came back.
                     DoUnsafeAssociateByItemUrl(newItemUrl)
@@ -1648,13 +1648,13 @@ check_loop:
         End Function
 
         ''' <summary>
-        ''' Calls CSOM.ez whenever the web has a request executor handle, whatever
+        ''' Calls CSOM.TurnOnVersioning whenever the web has a request executor handle, whatever
         ''' BeginUpdateMetadata did.
         ''' </summary>
         Public Function EndUpdateMetadata() As Object
 
             If (Me.ContainingList.ParentWeb.IsRequestExecutorHandleAvailable) Then
-                Me.ParentWeb.RequestManager.CSOM.ez(Me.ParentWeb, Me.ContainingList)
+                Me.ParentWeb.RequestManager.CSOM.TurnOnVersioning(Me.ParentWeb, Me.ContainingList)
             End If
         End Function
 

@@ -181,7 +181,7 @@ Partial Public Class SPWeb
     ''' BreakInheritance method
     ''' </summary>
     Public Sub BreakInheritance()
-        Me._hadsecurityinheritance = RequestManager.CSOM.AMLHO(Me)
+        Me._hadsecurityinheritance = RequestManager.CSOM.BreakWebInheritance(Me)
     End Sub
 
 
@@ -284,7 +284,7 @@ Partial Public Class SPWeb
         Dim _rootweb As SPWeb = Nothing
         Try
             If Version.Family >= SPVersionFamily.SharePoint2010 Then
-                _rootweb = CType(Me.RequestManager.CSOM.fg(Url), SPWeb)
+                _rootweb = CType(Me.RequestManager.CSOM.FetchRootWeb(Url), SPWeb)
             Else
                 ' Before 2010 the root is found by following ParentWeb recursively, one call per
                 ' nesting level. If a lookup fails partway, the highest web reached so far is

@@ -161,7 +161,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return GetAvailableFieldsSchema(web)
         End Function
 
-        Friend Function fg(ByVal webUrl As String) As Object
+        Friend Function FetchRootWeb(ByVal webUrl As String) As Object
             Return GetRootWeb(webUrl)
         End Function
 
@@ -185,27 +185,27 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return GetWebWithUrl(url)
         End Function
 
-        Friend Function eu(ByVal web As SPWeb, ByVal itemId As Integer, ByVal listId As Guid) As Boolean
+        Friend Function RemoveItem(ByVal web As SPWeb, ByVal itemId As Integer, ByVal listId As Guid) As Boolean
             Return DeleteItem(web, itemId, listId)
         End Function
 
-        Friend Function D6iQo(ByVal web As SPWeb, ByVal list As SPList) As Boolean
+        Friend Function TurnOffVersioning(ByVal web As SPWeb, ByVal list As SPList) As Boolean
             Return DisableVersioning(web, list)
         End Function
 
-        Friend Function ez(ByVal web As SPWeb, ByVal list As SPList) As Boolean
+        Friend Function TurnOnVersioning(ByVal web As SPWeb, ByVal list As SPList) As Boolean
             Return EnableVersioning(web, list)
         End Function
 
-        Friend Function D9k1V(ByVal web As SPWeb, ByVal list As SPList, ByVal itemId As Integer, ByVal values As NameValueCollection, ByVal timeZoneList As Dictionary(Of String, DateTimeKind), ByRef versionValue As String) As Boolean
+        Friend Function UpdateItemValues(ByVal web As SPWeb, ByVal list As SPList, ByVal itemId As Integer, ByVal values As NameValueCollection, ByVal timeZoneList As Dictionary(Of String, DateTimeKind), ByRef versionValue As String) As Boolean
             Return UpdateItemMetaData(web, list, itemId, values, timeZoneList, versionValue)
         End Function
 
-        Friend Function ew(ByVal web As SPWeb, ByVal list As SPList, ByVal fileName As String, ByVal folder As String, ByVal values As NameValueCollection, ByVal timeZoneList As Dictionary(Of String, DateTimeKind), ByRef id As Integer, ByRef refUrl As String, ByRef title As String, ByRef uiVersionString As String) As Boolean
+        Friend Function EditItemFile(ByVal web As SPWeb, ByVal list As SPList, ByVal fileName As String, ByVal folder As String, ByVal values As NameValueCollection, ByVal timeZoneList As Dictionary(Of String, DateTimeKind), ByRef id As Integer, ByRef refUrl As String, ByRef title As String, ByRef uiVersionString As String) As Boolean
             Return Edit(web, list, fileName, folder, values, timeZoneList, id, refUrl, title, uiVersionString)
         End Function
 
-        Friend Function AMLHO(ByVal web As SPWeb) As Boolean
+        Friend Function BreakWebInheritance(ByVal web As SPWeb) As Boolean
             Return BreakInheritance(web)
         End Function
 
