@@ -804,7 +804,7 @@ Namespace Pelvera.SharePoint.Remoting
                 method.ID = "1"
                 method.Field.Add(New Remoting.Schema.XFieldListItem("ID", CStr(Me.ID)))
 
-                Dim response As XmlElement = Me.ParentWeb.RequestManager.Soap.abw(Me.ParentWeb.Url, String.Empty, Me.ContainingList.ID.ToString, String.Empty, method)
+                Dim response As XmlElement = Me.ParentWeb.RequestManager.Soap.UpdateListItems(Me.ParentWeb.Url, String.Empty, Me.ContainingList.ID.ToString, String.Empty, method)
 
                 ' no error - success
                 If response.FirstChild("ErrorText") Is Nothing Then
@@ -1556,7 +1556,7 @@ check_loop:
                             folderUrl = Me.ContainingList.OriginalServerRelativeUrl
                         End If
 
-                        Dim response As XmlElement = Me.RequestManager.Soap.abw(Me.ParentWeb.Url, folderUrl, Me.ContainingList.ID.ToString, CStr(Me.ContainingList.Version), method)
+                        Dim response As XmlElement = Me.RequestManager.Soap.UpdateListItems(Me.ParentWeb.Url, folderUrl, Me.ContainingList.ID.ToString, CStr(Me.ContainingList.Version), method)
 
                         ' Process Updated Item properties...
                         If Not response Is Nothing Then
@@ -1780,7 +1780,7 @@ check_loop:
                 If Me.ParentWeb.Version.Family = SPVersionFamily.SharePoint2003 Then
 
                     If _status <> RequestManagement.RemoteObjectStatus.Verified Then
-                        If Me.ParentWeb.RequestManager.Soap.otyjsZ(Me.ParentWeb.Url, Me.ContainingList.ID.ToString(), Me.ID.ToString(), True, itemNode) Then
+                        If Me.ParentWeb.RequestManager.Soap.LoadItemProperites(Me.ParentWeb.Url, Me.ContainingList.ID.ToString(), Me.ID.ToString(), True, itemNode) Then
                             SPUtility.LoadProperties(CType(itemNode, XmlElement), Me.ContainingList, _listItemProperties, _properties, _originalCreatedBy, _originalModifiedBy)
                             Me._status = RequestManagement.RemoteObjectStatus.Verified
                         Else
@@ -1791,7 +1791,7 @@ check_loop:
                 ElseIf Me.ParentWeb.Version.Family = SPVersionFamily.SharePoint2007 Then
                     If Me._status <> RequestManagement.RemoteObjectStatus.Verified Then
 
-                        If Me.ParentWeb.RequestManager.Soap.otyjsZ(Me.ParentWeb.Url, relativePath, Me._properties) Then
+                        If Me.ParentWeb.RequestManager.Soap.LoadItemProperites(Me.ParentWeb.Url, relativePath, Me._properties) Then
                             _status = RequestManagement.RemoteObjectStatus.Verified
                         Else
                             _status = RequestManagement.RemoteObjectStatus.[Error]

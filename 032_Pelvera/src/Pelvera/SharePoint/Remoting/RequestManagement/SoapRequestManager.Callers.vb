@@ -122,23 +122,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return UpdateListItem(webUrl, folderPath, listGuid, listVersion, listItem)
         End Function
 
-        Friend Function abw(ByVal webUrl As String, ByVal folderPath As String, ByVal listGuid As String, ByVal listVersion As String, ByVal listItem As XMethodListItem) As XmlElement
-            Return UpdateListItem(webUrl, folderPath, listGuid, listVersion, listItem)
-        End Function
-
         Friend Function LoadItemProperites(ByVal url As String, ByVal listName As String, ByVal itemKey As String, ByVal byItemId As Boolean, ByRef itemNode As XmlNode) As Boolean
             Return LoadMetadata(url, listName, itemKey, byItemId, itemNode)
         End Function
 
-        Friend Function otyjsZ(ByVal url As String, ByVal listName As String, ByVal itemKey As String, ByVal byItemId As Boolean, ByRef itemNode As XmlNode) As Boolean
-            Return LoadMetadata(url, listName, itemKey, byItemId, itemNode)
-        End Function
-
         Friend Function LoadItemProperites(ByVal url As String, ByVal itemUrl As String, ByRef fieldValues As Hashtable) As Boolean
-            Return LoadMetadata(url, itemUrl, fieldValues)
-        End Function
-
-        Friend Function otyjsZ(ByVal url As String, ByVal itemUrl As String, ByRef fieldValues As Hashtable) As Boolean
             Return LoadMetadata(url, itemUrl, fieldValues)
         End Function
 
