@@ -85,11 +85,11 @@ Namespace Pelvera.SharePoint.Remoting
 
     Partial Public Class SPListItemVersionCollection
 
-        Friend Sub bed()
+        Friend Sub LoadVersionFields()
             AssociateFields()
         End Sub
 
-        Friend Sub bef()
+        Friend Sub LoadVersionMetadata()
             AssociateMetadataforVersion()
         End Sub
 
@@ -174,7 +174,7 @@ Namespace Pelvera.SharePoint.Remoting
         End Sub
 
         ''' <summary>Finds the list item ID of the file or folder at a server-relative URL.</summary>
-        Friend Sub bhb(ByVal serverRelativeUrl As String, ByRef itemId As Integer)
+        Friend Sub FindListItemId(ByVal serverRelativeUrl As String, ByRef itemId As Integer)
             Try
                 Dim context As ClientContext = Me.RequestManager.CreateClientContext(Me.Url)
                 Dim item As ListItem = context.Web.GetFileByServerRelativeUrl(serverRelativeUrl).ListItemAllFields

@@ -125,7 +125,7 @@ Namespace Pelvera.SharePoint.Remoting
             _list = list
             _metadata = New NameValueCollection()
             _dateTimeKinds = New Dictionary(Of String, DateTimeKind)
-            _list.ParentWeb.bhb(_url, _id)
+            _list.ParentWeb.FindListItemId(_url, _id)
         End Sub
 
         ''' <summary>
@@ -156,7 +156,7 @@ Namespace Pelvera.SharePoint.Remoting
             End If
             _metadata = New NameValueCollection()
             _dateTimeKinds = New Dictionary(Of String, DateTimeKind)
-            _list.ParentWeb.bhb(_url, _id)
+            _list.ParentWeb.FindListItemId(_url, _id)
         End Sub
 
         ''' <summary>
@@ -178,7 +178,7 @@ Namespace Pelvera.SharePoint.Remoting
                 _exists = _id <> 0
             End If
 
-            _list.ParentWeb.bhb(_url, _id)
+            _list.ParentWeb.FindListItemId(_url, _id)
         End Sub
 
 #End Region
@@ -408,8 +408,8 @@ Namespace Pelvera.SharePoint.Remoting
                         _versions = New SPListItemVersionCollection(Me)
                         ParentWeb.RequestManager.SendRequest(RequestManagement.RequestType.CollectListItemVersions, _versions, False, "")
                         If _versions.Count > 0 Then
-                            _versions.bed()
-                            _versions.bef()
+                            _versions.LoadVersionFields()
+                            _versions.LoadVersionMetadata()
                         End If
                     End If
 
