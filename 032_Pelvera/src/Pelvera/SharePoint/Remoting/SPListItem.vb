@@ -125,7 +125,7 @@ Namespace Pelvera.SharePoint.Remoting
             _list = list
             _metadata = New NameValueCollection()
             _dateTimeKinds = New Dictionary(Of String, DateTimeKind)
-            _list.ParentWeb.bhb(_url, _id)
+            _list.ParentWeb.FindListItemId(_url, _id)
         End Sub
 
         ''' <summary>
@@ -156,7 +156,7 @@ Namespace Pelvera.SharePoint.Remoting
             End If
             _metadata = New NameValueCollection()
             _dateTimeKinds = New Dictionary(Of String, DateTimeKind)
-            _list.ParentWeb.bhb(_url, _id)
+            _list.ParentWeb.FindListItemId(_url, _id)
         End Sub
 
         ''' <summary>
@@ -178,7 +178,7 @@ Namespace Pelvera.SharePoint.Remoting
                 _exists = _id <> 0
             End If
 
-            _list.ParentWeb.bhb(_url, _id)
+            _list.ParentWeb.FindListItemId(_url, _id)
         End Sub
 
 #End Region
@@ -408,8 +408,8 @@ Namespace Pelvera.SharePoint.Remoting
                         _versions = New SPListItemVersionCollection(Me)
                         ParentWeb.RequestManager.SendRequest(RequestManagement.RequestType.CollectListItemVersions, _versions, False, "")
                         If _versions.Count > 0 Then
-                            _versions.bed()
-                            _versions.bef()
+                            _versions.LoadVersionFields()
+                            _versions.LoadVersionMetadata()
                         End If
                     End If
 
@@ -804,7 +804,7 @@ Namespace Pelvera.SharePoint.Remoting
                 method.ID = "1"
                 method.Field.Add(New Remoting.Schema.XFieldListItem("ID", CStr(Me.ID)))
 
-                Dim response As XmlElement = Me.ParentWeb.RequestManager.Soap.abw(Me.ParentWeb.Url, String.Empty, Me.ContainingList.ID.ToString, String.Empty, method)
+                Dim response As XmlElement = Me.ParentWeb.RequestManager.Soap.UpdateListItems(Me.ParentWeb.Url, String.Empty, Me.ContainingList.ID.ToString, String.Empty, method)
 
                 ' no error - success
                 If response.FirstChild("ErrorText") Is Nothing Then
@@ -816,7 +816,7 @@ Namespace Pelvera.SharePoint.Remoting
                     ErrorLog.ActiveErrorLogWriter.WriteToLog("SPListItem", "Delete-Soap", response.FirstChild("ErrorText").InnerText)
                 End If
             Else
-                If Me.ParentWeb.RequestManager.CSOM.eu(Me.ParentWeb, Me.ID, Me.ParentFolder.ListGuid) Then
+                If Me.ParentWeb.RequestManager.CSOM.RemoveItem(Me.ParentWeb, Me.ID, Me.ParentFolder.ListGuid) Then
                     Me._status = RequestManagement.RemoteObjectStatus.NotVerified
                     Me._exists = False
                     Return True
@@ -1232,7 +1232,7 @@ Namespace Pelvera.SharePoint.Remoting
                         userName = ""
                         ' A userId still "-1" after this call counts as not found. A found user is
                         ' stored as "id;#name".
-                        errMessage = field.aqp(value.Trim(), userId, userName)
+                        errMessage = field.ResolveUserMetadata(value.Trim(), userId, userName)
                         If userId <> "-1" Then
                             value = userId + ";#" + userName
                         Else
@@ -1266,13 +1266,13 @@ Namespace Pelvera.SharePoint.Remoting
                         ' The result joins "id;#name" pairs with ";#" and has no leading or
                         ' trailing ";#", e.g. "4;#A;#9;#B". This differs from the LookupMulti
                         ' format. Unresolved users are left out, and only the text returned by
-                        ' field.aqp is reported for them.
+                        ' field.ResolveUserMetadata is reported for them.
                         For Each term As [String] In rpcSplit
                             userId = "-1"
                             userName = ""
 
                             If term.Trim() <> [String].Empty Then
-                                errMessage += field.aqp(term.Trim(), userId, userName)
+                                errMessage += field.ResolveUserMetadata(term.Trim(), userId, userName)
                                 If errMessage <> [String].Empty AndAlso Not errMessage.EndsWith(ControlChars.Lf) Then
                                     errMessage += ControlChars.Lf
                                 End If
@@ -1429,14 +1429,14 @@ check_loop:
         End Property
 
         ''' <summary>
-        ''' Calls CSOM.D6iQo only when turnOffListVersioning is set and the web has a request
+        ''' Calls CSOM.TurnOffVersioning only when turnOffListVersioning is set and the web has a request
         ''' executor handle. Otherwise it reports success without a server call.
         ''' </summary>
         Public Function BeginAttachmentPreperation(ByVal turnOffListVersioning As Boolean) As Boolean
             Dim result As Boolean = False
 
             If (turnOffListVersioning AndAlso Me.ContainingList.ParentWeb.IsRequestExecutorHandleAvailable) Then
-                result = Me.ParentWeb.RequestManager.CSOM.D6iQo(Me.ParentWeb, Me.ContainingList)
+                result = Me.ParentWeb.RequestManager.CSOM.TurnOffVersioning(Me.ParentWeb, Me.ContainingList)
             Else
                 result = True
             End If
@@ -1445,14 +1445,14 @@ check_loop:
         End Function
 
         ''' <summary>
-        ''' Calls CSOM.ez whenever the handle is available, whether or not
+        ''' Calls CSOM.TurnOnVersioning whenever the handle is available, whether or not
         ''' BeginAttachmentPreperation made a call. Without the handle it returns True.
         ''' </summary>
         Public Function EndAttachmentPreperation() As Boolean
             Dim result As Boolean = True
 
             If (Me.ContainingList.ParentWeb.IsRequestExecutorHandleAvailable) Then
-                Return Me.ParentWeb.RequestManager.CSOM.ez(Me.ParentWeb, Me.ContainingList)
+                Return Me.ParentWeb.RequestManager.CSOM.TurnOnVersioning(Me.ParentWeb, Me.ContainingList)
             Else
                 Return result
             End If
@@ -1466,7 +1466,7 @@ check_loop:
 
 
             If (turnOffListVersioning AndAlso Me.ParentWeb.IsRequestExecutorHandleAvailable) Then
-                Return Me.ParentWeb.RequestManager.CSOM.D6iQo(Me.ParentWeb, Me.ContainingList)
+                Return Me.ParentWeb.RequestManager.CSOM.TurnOffVersioning(Me.ParentWeb, Me.ContainingList)
             Else
                 '"UpdateMetaDataProperty not implemented for older version of SharePoint."
             End If
@@ -1489,7 +1489,7 @@ check_loop:
                 culture = New System.Globalization.CultureInfo(Me.ContainingList.Locale, False)
                 ' Exists contacts the server before the ID is checked.
                 If Me.Exists AndAlso Me.ID > 0 Then
-                    Return Me.ParentWeb.RequestManager.CSOM.D9k1V(Me.ParentWeb, Me.ContainingList, Me.ID, _metadata, _dateTimeKinds, _versionString)
+                    Return Me.ParentWeb.RequestManager.CSOM.UpdateItemValues(Me.ParentWeb, Me.ContainingList, Me.ID, _metadata, _dateTimeKinds, _versionString)
                 Else
                     Dim parentUrl As String = String.Empty
                     ' The new item goes into the list root when the parent folder is the list's
@@ -1504,7 +1504,7 @@ check_loop:
                     Dim newItemUrl As String = String.Empty
                     ' The "Title" metadata entry is passed on its own; it is Nothing when no Title
                     ' was set.
-                    result = Me.ParentWeb.RequestManager.CSOM.ew(Me.ParentWeb, Me.ContainingList, Me._metadata.Item("Title"), parentUrl, Me._metadata, _dateTimeKinds, Me._id, newItemUrl, Me._title, Me._versionString)
+                    result = Me.ParentWeb.RequestManager.CSOM.EditItemFile(Me.ParentWeb, Me.ContainingList, Me._metadata.Item("Title"), parentUrl, Me._metadata, _dateTimeKinds, Me._id, newItemUrl, Me._title, Me._versionString)
                     ' Rebinds this object to the new item's URL and reloads its state. The item
                     ' counts as existing only when a positive ID came back.
                     DoUnsafeAssociateByItemUrl(newItemUrl)
@@ -1556,7 +1556,7 @@ check_loop:
                             folderUrl = Me.ContainingList.OriginalServerRelativeUrl
                         End If
 
-                        Dim response As XmlElement = Me.RequestManager.Soap.abw(Me.ParentWeb.Url, folderUrl, Me.ContainingList.ID.ToString, CStr(Me.ContainingList.Version), method)
+                        Dim response As XmlElement = Me.RequestManager.Soap.UpdateListItems(Me.ParentWeb.Url, folderUrl, Me.ContainingList.ID.ToString, CStr(Me.ContainingList.Version), method)
 
                         ' Process Updated Item properties...
                         If Not response Is Nothing Then
@@ -1648,13 +1648,13 @@ check_loop:
         End Function
 
         ''' <summary>
-        ''' Calls CSOM.ez whenever the web has a request executor handle, whatever
+        ''' Calls CSOM.TurnOnVersioning whenever the web has a request executor handle, whatever
         ''' BeginUpdateMetadata did.
         ''' </summary>
         Public Function EndUpdateMetadata() As Object
 
             If (Me.ContainingList.ParentWeb.IsRequestExecutorHandleAvailable) Then
-                Me.ParentWeb.RequestManager.CSOM.ez(Me.ParentWeb, Me.ContainingList)
+                Me.ParentWeb.RequestManager.CSOM.TurnOnVersioning(Me.ParentWeb, Me.ContainingList)
             End If
         End Function
 
@@ -1750,7 +1750,7 @@ check_loop:
             Dim associatedPermissions As System.Collections.Generic.List(Of Microsoft.SharePoint.Client.RoleAssignment) = New System.Collections.Generic.List(Of Microsoft.SharePoint.Client.RoleAssignment)()
 
             Try
-                associatedPermissions = Me.ParentWeb.RequestManager.CSOM.gd(Me.ParentWeb, Me.ContainingList.ID, CStr(Me.ID), hasUniqueRoleAssignment)
+                associatedPermissions = Me.ParentWeb.RequestManager.CSOM.GetItemPermissions(Me.ParentWeb, Me.ContainingList.ID, CStr(Me.ID), hasUniqueRoleAssignment)
             Catch ex As Exception
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SPListItem", "GetAssociatedPermissionForItem", "Preparation", ex.Message)
             End Try
@@ -1780,7 +1780,7 @@ check_loop:
                 If Me.ParentWeb.Version.Family = SPVersionFamily.SharePoint2003 Then
 
                     If _status <> RequestManagement.RemoteObjectStatus.Verified Then
-                        If Me.ParentWeb.RequestManager.Soap.otyjsZ(Me.ParentWeb.Url, Me.ContainingList.ID.ToString(), Me.ID.ToString(), True, itemNode) Then
+                        If Me.ParentWeb.RequestManager.Soap.LoadItemProperites(Me.ParentWeb.Url, Me.ContainingList.ID.ToString(), Me.ID.ToString(), True, itemNode) Then
                             SPUtility.LoadProperties(CType(itemNode, XmlElement), Me.ContainingList, _listItemProperties, _properties, _originalCreatedBy, _originalModifiedBy)
                             Me._status = RequestManagement.RemoteObjectStatus.Verified
                         Else
@@ -1791,7 +1791,7 @@ check_loop:
                 ElseIf Me.ParentWeb.Version.Family = SPVersionFamily.SharePoint2007 Then
                     If Me._status <> RequestManagement.RemoteObjectStatus.Verified Then
 
-                        If Me.ParentWeb.RequestManager.Soap.otyjsZ(Me.ParentWeb.Url, relativePath, Me._properties) Then
+                        If Me.ParentWeb.RequestManager.Soap.LoadItemProperites(Me.ParentWeb.Url, relativePath, Me._properties) Then
                             _status = RequestManagement.RemoteObjectStatus.Verified
                         Else
                             _status = RequestManagement.RemoteObjectStatus.[Error]

@@ -11,19 +11,19 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
     Partial Public Class SoapRequestManager
 
         Friend Sub CollectSubAreas(ByVal request As IAreaCollectRequest)
-            XXE9Q(request)
+            GatherAreas(request)
         End Sub
 
         Friend Sub CollectSubWebs(ByVal request As IWebCollectRequest)
-            lNIVfZ(request)
+            GatherWebs(request)
         End Sub
 
         Friend Sub CollectLists(ByVal request As IListCollectRequest, ByVal collectExtended As Boolean, ByVal outputFilePath As String)
-            aay(request, collectExtended, outputFilePath)
+            GatherLists(request, collectExtended, outputFilePath)
         End Sub
 
         Friend Sub CollectListsBySearchQuery(ByVal request As IListCollectQueryRequest)
-            aaz(request)
+            GatherListsByQuery(request)
         End Sub
 
         Friend Sub CollectFileVerisions(ByVal request As IVersionCollectRequest)
@@ -47,11 +47,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         End Sub
 
         Friend Sub CollectMembers(ByVal request As IMemberCollectRequest, ByVal includeGroups As Boolean)
-            aaw(request, includeGroups)
+            GatherMembers(request, includeGroups)
         End Sub
 
         Friend Sub CollectPrincipals(ByVal request As IPrincipalCollectRequest)
-            aax(request)
+            GatherPrincipals(request)
         End Sub
 
         Friend Sub CollectSearchResults(ByVal request As ISearchCollectRequest, ByVal collectAll As Boolean)
@@ -70,7 +70,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             ResumeCollect(collectorID)
         End Sub
 
-        Friend Function abf(ByVal areaService As AreaService, ByVal applyToAreaId As Guid, ByVal selectedAreaUrl As String) As Guid
+        Friend Function FetchAreaId(ByVal areaService As AreaService, ByVal applyToAreaId As Guid, ByVal selectedAreaUrl As String) As Guid
             Return FetchArea(areaService, applyToAreaId, selectedAreaUrl)
         End Function
 
@@ -82,7 +82,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return GetListItemVersionsXmlResult(webUrl, listID, itemID, viewFields)
         End Function
 
-        Friend Function r6tE3Z(ByVal url As String, ByVal listId As Guid, ByVal listTitle As String, ByVal retry As Boolean) As XmlElement
+        Friend Function FetchListXml(ByVal url As String, ByVal listId As Guid, ByVal listTitle As String, ByVal retry As Boolean) As XmlElement
             Return GetListXmlResult(url, listId, listTitle, retry)
         End Function
 
@@ -122,23 +122,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             Return UpdateListItem(webUrl, folderPath, listGuid, listVersion, listItem)
         End Function
 
-        Friend Function abw(ByVal webUrl As String, ByVal folderPath As String, ByVal listGuid As String, ByVal listVersion As String, ByVal listItem As XMethodListItem) As XmlElement
-            Return UpdateListItem(webUrl, folderPath, listGuid, listVersion, listItem)
-        End Function
-
         Friend Function LoadItemProperites(ByVal url As String, ByVal listName As String, ByVal itemKey As String, ByVal byItemId As Boolean, ByRef itemNode As XmlNode) As Boolean
             Return LoadMetadata(url, listName, itemKey, byItemId, itemNode)
         End Function
 
-        Friend Function otyjsZ(ByVal url As String, ByVal listName As String, ByVal itemKey As String, ByVal byItemId As Boolean, ByRef itemNode As XmlNode) As Boolean
-            Return LoadMetadata(url, listName, itemKey, byItemId, itemNode)
-        End Function
-
         Friend Function LoadItemProperites(ByVal url As String, ByVal itemUrl As String, ByRef fieldValues As Hashtable) As Boolean
-            Return LoadMetadata(url, itemUrl, fieldValues)
-        End Function
-
-        Friend Function otyjsZ(ByVal url As String, ByVal itemUrl As String, ByRef fieldValues As Hashtable) As Boolean
             Return LoadMetadata(url, itemUrl, fieldValues)
         End Function
 
@@ -199,11 +187,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         End Function
 
         Friend Sub CollectListInventory(ByVal request As ICollectInventoryRequest, ByVal collectExtended As Boolean, ByVal web As SPWeb, ByVal librariesOnly As Boolean, ByVal outputFilePath As String)
-            aay(request, collectExtended, web, librariesOnly, outputFilePath)
+            GatherLists(request, collectExtended, web, librariesOnly, outputFilePath)
         End Sub
 
         Friend Sub CollectWebInventory(ByVal request As ICollectInventoryRequest)
-            lNIVfZ(request)
+            GatherWebs(request)
         End Sub
 
         Friend Function ConnectSearchService(ByVal request As IServiceRequest) As IService
@@ -221,11 +209,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         Partial Private Class SearchListItemCollector
 
             Private Sub enterprisesearchService_QueryCompleted(ByVal sender As Object, ByVal e As EnterpriseSearchManagement.QueryCompletedEventArgs)
-                aeq(sender, e)
+                CollectEnterpriseSearchResultCompleted(sender, e)
             End Sub
 
             Private Sub standardSearchService_QueryCompleted(ByVal sender As Object, ByVal e As StandardSearchManagement.QueryCompletedEventArgs)
-                cujuw(sender, e)
+                CollectStandardSearchResultCompleted(sender, e)
             End Sub
 
             Private Sub aeo()
@@ -264,7 +252,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                     cache.CachedListGuid = csj.ListGuid
                     cache.CachedFieldTypes = csk.acx
                     cache.CachedFolders = csk.adf
-                    cache.CachedItems = csk.dc5GX
+                    cache.CachedItems = csk.FieldBatches
                 End Sub
             End Class
 
@@ -304,7 +292,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 End Get
             End Property
 
-            Friend ReadOnly Property dc5GX() As List(Of String)
+            Friend ReadOnly Property FieldBatches() As List(Of String)
                 Get
                     Return CachedItems
                 End Get

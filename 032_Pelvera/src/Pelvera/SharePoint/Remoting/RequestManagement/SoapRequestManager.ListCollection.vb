@@ -15,7 +15,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' <summary>
         ''' Collects the subwebs present in the URL specified by the user
         ''' </summary>        
-        Friend Sub lNIVfZ(ByVal request As ICollectInventoryRequest)
+        Friend Sub GatherWebs(ByVal request As ICollectInventoryRequest)
             Dim webService As Pelvera.SharePoint.Remoting.WebManagement.Webs = Nothing
             Dim webNodes As XmlNode = Nothing
 
@@ -27,7 +27,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 webService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.Web)
                 webService.Credentials = Credentials
 
-                zv.AssociateCredentialConfiguration(webService, request.Url)
+                _manager.AssociateCredentialConfiguration(webService, request.Url)
                 webNodes = webService.GetWebCollection()
                 If Not (webNodes Is Nothing) Then
 
@@ -93,7 +93,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' no path, each list node is reported as it stands. Otherwise each list is parsed and
         ''' reported, honouring cancellation and CollectLibrariesOnly.
         ''' </summary>
-        Friend Sub aay(ByVal request As IListCollectRequest, ByVal collectExtended As Boolean, Optional ByVal outputFilePath As String = "")
+        Friend Sub GatherLists(ByVal request As IListCollectRequest, ByVal collectExtended As Boolean, Optional ByVal outputFilePath As String = "")
             '' Creating the list service reference and setting the URL propety
             Dim listService As Pelvera.SharePoint.Remoting.ListManagement.Lists = Nothing
             Dim listCollection As XmlNode
@@ -107,7 +107,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 listService = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
                 listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 listService.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(listService, request.Url)
+                _manager.AssociateCredentialConfiguration(listService, request.Url)
                 listCollection = listService.GetListCollection()
 
                 Dim title, listId, rootFolderUrl, webUrl As String
@@ -153,7 +153,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                         Try
                             ' This is checked before each list, so lists already reported stay
                             ' reported and the stop is logged once.
-                            If (zv.CancelRequested) Then
+                            If (_manager.CancelRequested) Then
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
                                     "CollectList", _
                                     "User canceled the list enumeration process")
@@ -281,7 +281,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' with an absolute URL built from web.Url, and it filters on the librariesOnly argument
         ''' instead of request.CollectLibrariesOnly.
         ''' </summary>
-        Friend Sub aay(ByVal request As ICollectInventoryRequest, ByVal collectExtended As Boolean, ByVal web As SPWeb, ByVal librariesOnly As Boolean, Optional ByVal outputFilePath As String = "")
+        Friend Sub GatherLists(ByVal request As ICollectInventoryRequest, ByVal collectExtended As Boolean, ByVal web As SPWeb, ByVal librariesOnly As Boolean, Optional ByVal outputFilePath As String = "")
             '' Creating the list service reference and setting the URL propety
             Dim listService As Pelvera.SharePoint.Remoting.ListManagement.Lists = Nothing
             Dim listCollection As XmlNode
@@ -295,7 +295,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 listService = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
                 listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 listService.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(listService, request.Url)
+                _manager.AssociateCredentialConfiguration(listService, request.Url)
                 listCollection = listService.GetListCollection()
 
                 Dim listId, rootFolderUrl, title, webUrl As String
@@ -338,7 +338,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 Else
                     For Each listNode As System.Xml.XmlNode In listCollection
                         Try
-                            If (zv.CancelRequested) Then
+                            If (_manager.CancelRequested) Then
                                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", _
                                     "CollectList", _
                                     "User canceled the list enumeration process")
@@ -441,7 +441,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
         ''' the list collection. Errors are logged and not rethrown, so a failure looks like an
         ''' empty result to the caller.
         ''' </summary>
-        Friend Sub aaz(ByVal request As IListCollectQueryRequest)
+        Friend Sub GatherListsByQuery(ByVal request As IListCollectQueryRequest)
             Dim listService As Pelvera.SharePoint.Remoting.ListManagement.Lists = Nothing
             Dim listNodes As XmlNodeList
 
@@ -449,7 +449,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 listService = New Pelvera.SharePoint.Remoting.ListManagement.Lists()
                 listService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.List)
                 listService.Credentials = Me.Credentials
-                zv.AssociateCredentialConfiguration(listService, request.Url)
+                _manager.AssociateCredentialConfiguration(listService, request.Url)
 
                 Dim namespaceManager As New XmlNamespaceManager(New NameTable())
                 ' The collection's elements are in this namespace and XPath 1.0 has no default

@@ -181,7 +181,7 @@ Partial Public Class SPWeb
     ''' BreakInheritance method
     ''' </summary>
     Public Sub BreakInheritance()
-        Me._hadsecurityinheritance = RequestManager.CSOM.AMLHO(Me)
+        Me._hadsecurityinheritance = RequestManager.CSOM.BreakWebInheritance(Me)
     End Sub
 
 
@@ -259,7 +259,7 @@ Partial Public Class SPWeb
         Try
             ' On any exception the empty list created above is returned, so callers get an empty
             ' result instead of an exception.
-            _Returnlist = RequestManager.CSOM.SOqZm(Me)
+            _Returnlist = RequestManager.CSOM.GetWebPermissions(Me)
         Catch ex As Exception
             ErrorLog.ActiveErrorLogWriter.WriteToLog("SPWeb", "GetAssociatedPermissionForweb", "Preparation", ex.Message)
         End Try
@@ -284,7 +284,7 @@ Partial Public Class SPWeb
         Dim _rootweb As SPWeb = Nothing
         Try
             If Version.Family >= SPVersionFamily.SharePoint2010 Then
-                _rootweb = CType(Me.RequestManager.CSOM.fg(Url), SPWeb)
+                _rootweb = CType(Me.RequestManager.CSOM.FetchRootWeb(Url), SPWeb)
             Else
                 ' Before 2010 the root is found by following ParentWeb recursively, one call per
                 ' nesting level. If a lookup fails partway, the highest web reached so far is

@@ -8,7 +8,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
     Partial Public Class SoapRequestManager
 
         Private zs As ListItemCollectorCache
-        Private VCpRP As ListItemCollector
+        Private _currentCollector As ListItemCollector
 
 #Region "Request - View Collection"
 
@@ -28,7 +28,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
             If versionFamily >= SPVersionFamily.SharePoint2010 Then
 
                 Dim context As ClientContext = _
-                    Me.zv.CreateClientContext(request.Url)
+                    Me._manager.CreateClientContext(request.Url)
 
                 Try
                     ' This Try has no Catch, so a failure loading the list or its views reaches
@@ -101,7 +101,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                     viewService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.View)
                     viewService.Credentials = Credentials
-                    Me.zv.AssociateCredentialConfiguration(viewService, request.Url)
+                    Me._manager.AssociateCredentialConfiguration(viewService, request.Url)
                     viewCollectionNode = viewService.GetViewCollection(request.ListGuid.ToString())
 
                     If extendedResult Then
@@ -152,7 +152,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 #Region "Request - List Item Collection"
 
         ''' <summary>
-        ''' Runs one item collection with its own collector, recorded in VCpRP. Errors are logged
+        ''' Runs one item collection with its own collector, recorded in _currentCollector. Errors are logged
         ''' with the inner exception's message and stack trace, not rethrown.
         ''' </summary>
         Friend Sub CollectListItems(ByVal request As Pelvera.SharePoint.Remoting.RequestManagement.IListItemCollectRequest, _
@@ -160,11 +160,11 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                                     Optional ByVal extendedResult As Boolean = False)
             Dim collector As ListItemCollector = Nothing
             Try
-                collector = New ListItemCollector(Me.zv, request, includeDetails, Nothing)
-                Me.VCpRP = collector
+                collector = New ListItemCollector(Me._manager, request, includeDetails, Nothing)
+                Me._currentCollector = collector
                 ' A pending cancel skips collection, but the collector is still disposed or kept
                 ' as below.
-                If Not Me.zv.CancelRequested Then
+                If Not Me._manager.CancelRequested Then
                     collector.Collect()
                 End If
             Catch ex As Exception
@@ -177,9 +177,9 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItem", ex.Message, innerMessage, innerStackTrace)
             Finally
                 If Not collector Is Nothing Then
-                    ' A collector whose ID is in zx is left undisposed and stays usable after this
+                    ' A collector whose ID is in _suspendedCollectors is left undisposed and stays usable after this
                     ' method returns. Every other collector is disposed here.
-                    If Me.zx.ContainsKey(collector.CollectorID) Then
+                    If Me._suspendedCollectors.ContainsKey(collector.CollectorID) Then
                         ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectListItem", collector.CollectorID, "Detected as suspended, then dispose is skipped")
                     Else
                         collector.Dispose()
@@ -200,10 +200,10 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
                 ' One n instance is created on first use and reused by every shared collection.
                 ' Only the per-call collector is disposed.
                 If Me.zs Is Nothing Then
-                    Me.zs = New ListItemCollectorCache(Me.zv)
+                    Me.zs = New ListItemCollectorCache(Me._manager)
                 End If
-                collector = New ListItemCollector(Me.zv, request, True, Me.zs)
-                If Not Me.zv.CancelRequested Then
+                collector = New ListItemCollector(Me._manager, request, True, Me.zs)
+                If Not Me._manager.CancelRequested Then
                     collector.Collect()
                 End If
             Catch ex As Exception
@@ -246,7 +246,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 versionService.Url = HttpRequestManager.GetManagementUrl(webUrl, HttpRequestManager.SPWebServiceManagementName.Version)
                 versionService.Credentials = Me.Credentials
-                Me.zv.AssociateCredentialConfiguration(versionService, webUrl)
+                Me._manager.AssociateCredentialConfiguration(versionService, webUrl)
                 versionsElement = versionService.GetVersions(fileUrl)
             Catch ex As SoapException
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFileVersions", ex.Message, ex.Detail.InnerText, webUrl, fileUrl)
@@ -294,7 +294,7 @@ Namespace Pelvera.SharePoint.Remoting.RequestManagement
 
                 versionService.Url = HttpRequestManager.GetManagementUrl(request.Url, HttpRequestManager.SPWebServiceManagementName.Version)
                 versionService.Credentials = Credentials
-                Me.zv.AssociateCredentialConfiguration(versionService, request.Url)
+                Me._manager.AssociateCredentialConfiguration(versionService, request.Url)
                 versionsElement = versionService.GetVersions(request.RelativeUrl)
             Catch ex As SoapException
                 ErrorLog.ActiveErrorLogWriter.WriteToLog("SoapRequestManager", "CollectFileVersions", ex.Message, ex.Detail.InnerText, _
