@@ -7,14 +7,14 @@ Imports App.Export.Forms
 Namespace ActivityReports
     Partial Public Class ActivityLogReport
 
-        ''' <summary>The kinds of the log's rows (ActivityLogReport.7.vb:39-46).</summary>
+        ''' <summary>The kinds of the log's rows (ActivityLogReport.RowImport.vb:39-46).</summary>
         Public Enum Type
             Site
             SubSite
             Folder
         End Enum
 
-        ''' <summary>The HTML of the report page (ActivityLogReport.13.vb:340).</summary>
+        ''' <summary>The HTML of the report page (ActivityLogReport.LinksAndHtmlReport.vb:340).</summary>
         Private strbuilder As New StringBuilder()
 
         ''' <summary>The run's task settings under the names the writers read.</summary>
@@ -118,7 +118,7 @@ Namespace usynL
 End Namespace
 
 Namespace AppEnvironment
-    ''' <summary>The redraw lock under the activity report's names (ActivityLogReport.vb:216-349, .11.vb:190, .13.vb:626).</summary>
+    ''' <summary>The redraw lock under the activity report's names (ActivityLogReport.vb:216-349, .GridRowsAndWorkbook.vb:190, .LinksAndHtmlReport.vb:626).</summary>
     Partial Friend NotInheritable Class NativeHandles
 
         ''' <summary>Locks the grid's redrawing while its rows are built; IntPtr.Zero releases it.</summary>
@@ -152,7 +152,7 @@ Namespace AppEnvironment
 End Namespace
 
 Namespace ActivityReports
-    ''' <summary>The status dialog's event values under the activity report's names (ActivityLogReport.13.vb:262-266).</summary>
+    ''' <summary>The status dialog's event values under the activity report's names (ActivityLogReport.LinksAndHtmlReport.vb:262-266).</summary>
     Friend Module ReportProgressNames
         <System.Runtime.CompilerServices.Extension>
         Public Function GetCommandText(ByVal e As usynL.ProgressEventArgs) As String
@@ -166,7 +166,7 @@ Namespace ActivityReports
     End Module
 
     Partial Public Class ActivityLogReport
-        ' The pages under the names of the other version's Load (ActivityLogReport.2.vb:26-58).
+        ' The pages under the names of the other version's Load (ActivityLogReport.ViewLoading.vb:26-58).
         Private ReadOnly Property activityView As __na3baa5369d1786105fedee4c.ContentTreeForm
             Get
                 Return summaryPage
@@ -349,8 +349,8 @@ Namespace ActivityReports
         Private Delegate Function AddColumnDelegate(ByVal columnName As String, ByVal headerText As String) As Integer
         Private Delegate Function AddLinkColumnDelegate(ByVal column As DataGridViewColumn) As Integer
 
-        ' The page writers under the names of the other version's Load and Serialize (ActivityLogReport.2.vb:26-58,
-        ' .10.vb:270, .11.vb:373-388): the writers of the same pages that no caller names.
+        ' The page writers under the names of the other version's Load and Serialize (ActivityLogReport.ViewLoading.vb:26-58,
+        ' .GridExport.vb:270, .GridRowsAndWorkbook.vb:373-388): the writers of the same pages that no caller names.
         Private Sub ExportGroups(ByVal writer As ReportWriter, ByVal groupId As Boolean, ByVal groupName As Boolean)
             ExportActivityRows(writer, groupId, groupName)
         End Sub
@@ -382,7 +382,7 @@ Namespace ActivityReports
             finishReport.Export()
         End Sub
 
-        ' The tree writers GridExporter calls (ActivityLogReport.13.vb:588-614): a row's children are loaded by
+        ' The tree writers GridExporter calls (ActivityLogReport.LinksAndHtmlReport.vb:588-614): a row's children are loaded by
         ' LoadChildRows, a child row is grouped under its folder by AddFolderRowToGroup/AddFolderRow.
         Private Sub AddTreeNodes(ByVal row As ExportControls.GridRow)
             LoadChildRows(row)
@@ -521,7 +521,7 @@ End Namespace
 
 Namespace usynL
     Partial Public Class StatusUpdater
-        ' The report's other names (ActivityLogReport.6.vb:194-359, .10.vb:75).
+        ' The report's other names (ActivityLogReport.AuditListing.vb:194-359, .GridExport.vb:75).
         Public Sub SetRunning(ByVal running As Boolean)
             SetBusy(running)
         End Sub
@@ -548,7 +548,7 @@ End Namespace
 
 Namespace AppEnvironment
     Partial Public NotInheritable Class AppPaths
-        ''' <summary>The folder the report's template workbook is written to (ActivityLogReport.11.vb:288), in the data folder.</summary>
+        ''' <summary>The folder the report's template workbook is written to (ActivityLogReport.GridRowsAndWorkbook.vb:288), in the data folder.</summary>
         Public Shared Function GetReportFolder() As String
             Return Path.Combine(GetDataFolder(), "Reports")
         End Function
@@ -562,7 +562,7 @@ Namespace AppEnvironment
 End Namespace
 
 Namespace AppCore
-    ''' <summary>The run's Access databases (ActivityLogReport.10.vb:44; the report's WorkbookSheets, as the batch pages').</summary>
+    ''' <summary>The run's Access databases (ActivityLogReport.GridExport.vb:44; the report's WorkbookSheets, as the batch pages').</summary>
     Partial Friend NotInheritable Class SheetReader
         Public Shared Function GetDatabaseConnectionString(ByVal databasePath As String, ByVal password As String) As String
             Dim builder As New System.Data.OleDb.OleDbConnectionStringBuilder()

@@ -303,7 +303,7 @@ Namespace ActivityReports
 End Namespace
 
 Namespace usynL
-    ''' <summary>The activity report's names for the status dialog's work (ActivityLogReport.13.vb:248-262).</summary>
+    ''' <summary>The activity report's names for the status dialog's work (ActivityLogReport.LinksAndHtmlReport.vb:248-262).</summary>
     Partial Public Class StatusUpdater
         Public Event TaskCompleted(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
@@ -318,7 +318,7 @@ Namespace usynL
 End Namespace
 
 Namespace ActivityReports
-    ''' <summary>Adds a row of values under a row of the report's tree grid (ActivityLogReport.10.vb:388-427, .11.vb:23-143).</summary>
+    ''' <summary>Adds a row of values under a row of the report's tree grid (ActivityLogReport.GridExport.vb:388-427, .GridRowsAndWorkbook.vb:23-143).</summary>
     Public Module GridRowCollectionAdd
         <System.Runtime.CompilerServices.Extension>
         Public Function Add(ByVal rows As Pelvera.DMS.Controls.TreeRowCollection, ByVal values As Object()) As ExportControls.GridRow
