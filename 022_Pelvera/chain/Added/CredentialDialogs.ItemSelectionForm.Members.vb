@@ -1,7 +1,7 @@
 ' Written: what CredentialDialogs/ItemSelectionForm calls and no file holds. Its two "add" steps (the process names
 ' BaseTitle.AddUpdateItem / Delete, run from its add buttons) put the picked items – the tree's selected node, or the
 ' selected entries of the item list – into the task's item list, as its twin Dialogs/SelectItemsDialog does
-' (SelectItemsDialog.3.vb AddItemsToUpdate/AddItemsToDelete), through the form's own PathMatcher delegate (the item
+' (SelectItemsDialog.TreeViewsAndItems.vb AddItemsToUpdate/AddItemsToDelete), through the form's own PathMatcher delegate (the item
 ' list's Add(path, reference, action)). The remote and model members it names are the built ones under this version's
 ' names (extension methods, each called as the form calls it).
 Imports System.Runtime.CompilerServices
