@@ -25,7 +25,7 @@ Public Class ListExportRunTests
                 Dim handle As IntPtr = window.Handle
                 ' The saved task's row, as the window adds a task the wizard saved.
                 ' The row is in the tree when its type cell's style is set under a placeholder column name, which
-                ' throws (TaskTree/MainForm.2.vb:244).
+                ' throws (TaskTree/MainForm.TaskTreeLoading.vb:244).
                 Try
                     GetType(App.TaskTree.MainForm).GetMethod("LoadTaskBase", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window, New Object() {taskName})
                 Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is ArgumentException

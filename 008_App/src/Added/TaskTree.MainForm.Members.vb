@@ -41,7 +41,7 @@ Namespace TaskTree
 
         ''' <summary>
         ''' Key of a task row: its name, its type and owner. The type has a field of its own (the constructor's second
-        ''' value is the row's run status or file, TaskTree/MainForm.2.vb): empty until LoadSelectedTask reads it from the
+        ''' value is the row's run status or file, TaskTree/MainForm.TaskTreeLoading.vb): empty until LoadSelectedTask reads it from the
         ''' task's settings.
         ''' </summary>
         Private Partial Structure TaskKey
