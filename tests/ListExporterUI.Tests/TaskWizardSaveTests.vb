@@ -16,7 +16,7 @@ Public Class TaskWizardSaveTests
 
     Friend Shared Function PageShownIn(ByVal owner As Control) As Control
         For Each child As Control In owner.Controls
-            If TypeOf child Is usynL.FormView AndAlso child.Visible Then Return child
+            If TypeOf child Is WizardViews.FormView AndAlso child.Visible Then Return child
             Dim inner As Control = PageShownIn(child)
             If inner IsNot Nothing Then Return inner
         Next

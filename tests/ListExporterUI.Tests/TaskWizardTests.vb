@@ -12,7 +12,7 @@ Public Class TaskWizardTests
     ''' <summary>The wizard page the form's container panel shows.</summary>
     Private Shared Function PageShownIn(ByVal owner As Control) As Control
         For Each child As Control In owner.Controls
-            If TypeOf child Is usynL.FormView Then Return child
+            If TypeOf child Is WizardViews.FormView Then Return child
             Dim inner As Control = PageShownIn(child)
             If inner IsNot Nothing Then Return inner
         Next

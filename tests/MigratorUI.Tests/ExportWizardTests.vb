@@ -285,8 +285,8 @@ Public Class ExportWizardTests
         Public ReadOnly Property DestinationCredential() As System.Net.ICredentials Implements ActivityLogExport.IExportTaskHost.DestinationCredential
         Public Property HasXPlicaServices() As Boolean Implements ActivityLogExport.IExportTaskHost.HasXPlicaServices
         Public Property HasSourceXPlicaServices() As Boolean Implements ActivityLogExport.IExportTaskHost.HasSourceXPlicaServices
-        Public Property SourceWeb() As Pelvera.SharePoint.Remoting.SPWeb Implements usynL.IViewHost.SourceWeb
-        Public Property DestinationWeb() As Pelvera.SharePoint.Remoting.SPWeb Implements usynL.IViewHost.DestinationWeb
+        Public Property SourceWeb() As Pelvera.SharePoint.Remoting.SPWeb Implements WizardViews.IViewHost.SourceWeb
+        Public Property DestinationWeb() As Pelvera.SharePoint.Remoting.SPWeb Implements WizardViews.IViewHost.DestinationWeb
         Public Property IsDirty() As Boolean Implements Pelvera.Windows.Application.UI.INavigator.IsDirty
         Public ReadOnly Property NextViewName() As String = "" Implements Pelvera.Windows.Application.UI.INavigator.NextViewName
         Public ReadOnly Property PreviousViewName() As String = "" Implements Pelvera.Windows.Application.UI.INavigator.PreviousViewName

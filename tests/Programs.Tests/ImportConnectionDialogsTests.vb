@@ -68,7 +68,7 @@ Public Class ImportConnectionDialogsTests
 
     ''' <summary>The dialog's runner (a WithEvents field), started with a process and the site's context.</summary>
     Private Sub RunBehindConnection(ByVal form As Form, ByVal runnerName As String, ByVal processName As String)
-        Dim runner As usynL.BackgroundTask = CType(form.GetType().GetProperty(runnerName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), usynL.BackgroundTask)
+        Dim runner As WizardViews.BackgroundTask = CType(form.GetType().GetProperty(runnerName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), WizardViews.BackgroundTask)
         Dim context As New ConnectionTypes.SiteContext(SiteUrl, _credentials)
         runner.__n8ac99317c1eaf9a81127e756(form, processName, New Object() {context})
     End Sub

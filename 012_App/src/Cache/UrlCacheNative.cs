@@ -130,7 +130,7 @@ namespace Cache
         /// nothing to enumerate. A non-null worker is polled after each entry and can end the walk
         /// early.
         /// </summary>
-        public static List<string> ListCacheEntries(usynL.__nf8556c77ce787ead4d373311 worker)
+        public static List<string> ListCacheEntries(WizardViews.__nf8556c77ce787ead4d373311 worker)
         {
             long groupId = 0;
             int entrySize = 0;

@@ -647,7 +647,7 @@ Partial Public Class ActivityLogView
     ''' The field is set only while ShowStatus runs and is Nothing afterwards.
     ''' </summary>
     Private Sub ShowProgressDialog(ByVal currentRow As TreeGridNode)
-        Me.processStatusUpdater1 = New usynL.ProcessStatusUpdater(False)
+        Me.processStatusUpdater1 = New WizardViews.ProcessStatusUpdater(False)
         Me.processStatusUpdater1.ShowStatus(Me.ActivityDialog, StringResources.LoadingStatus(), currentRow)
         Me.processStatusUpdater1 = Nothing
     End Sub

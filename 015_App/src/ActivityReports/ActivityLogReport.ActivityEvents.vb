@@ -150,7 +150,7 @@ Namespace ActivityReports
                 handler.TotalRowCount = TotalEventCount
                 handler.OnPrepareTreeView()
 
-                processStatusUpdater1 = New usynL.StatusUpdater(False)
+                processStatusUpdater1 = New WizardViews.StatusUpdater(False)
                 processStatusUpdater1.ShowProgress(True)
 
                 ' Rows are exported only if the reader was opened, the count query found events,

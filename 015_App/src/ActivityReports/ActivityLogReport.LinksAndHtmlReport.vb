@@ -9,7 +9,7 @@ Imports DocumentFormat.OpenXml.Packaging
 Imports DocumentFormat.OpenXml.Spreadsheet
 Imports ExportControls
 Imports Logging
-Imports usynL
+Imports WizardViews
 
 Namespace ActivityReports
 Partial Public Class ActivityLogReport

@@ -66,7 +66,7 @@ Namespace ActivityReports
     End Class
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
     ''' <summary>The activity report's names for the status dialog (ActivityLogReport*.vb).</summary>
     Partial Public Class StatusUpdater
         Private completed As Boolean
@@ -155,12 +155,12 @@ Namespace ActivityReports
     ''' <summary>The status dialog's event values under the activity report's names (ActivityLogReport.LinksAndHtmlReport.vb:262-266).</summary>
     Friend Module ReportProgressNames
         <System.Runtime.CompilerServices.Extension>
-        Public Function GetCommandText(ByVal e As usynL.ProgressEventArgs) As String
+        Public Function GetCommandText(ByVal e As WizardViews.ProgressEventArgs) As String
             Return e.Command
         End Function
 
         <System.Runtime.CompilerServices.Extension>
-        Public Function GetArgument(ByVal e As usynL.ProgressEventArgs) As Object
+        Public Function GetArgument(ByVal e As WizardViews.ProgressEventArgs) As Object
             Return e.nDYHUZ()
         End Function
     End Module
@@ -519,7 +519,7 @@ Namespace ExportControls
     End Class
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
     Partial Public Class StatusUpdater
         ' The report's other names (ActivityLogReport.AuditListing.vb:194-359, .GridExport.vb:75).
         Public Sub SetRunning(ByVal running As Boolean)

@@ -302,7 +302,7 @@ Namespace ActivityReports
     End Class
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
     ''' <summary>The activity report's names for the status dialog's work (ActivityLogReport.LinksAndHtmlReport.vb:248-262).</summary>
     Partial Public Class StatusUpdater
         Public Event TaskCompleted(ByVal sender As Object, ByVal e As ProgressEventArgs)

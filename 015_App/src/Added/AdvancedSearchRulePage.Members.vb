@@ -1,6 +1,6 @@
 ' The advanced search rule page's (AdvancedSearchRuleWizard.AdvancedSearchRulePage) members that it and its designer
-' call and no file holds: the banner texts (usynL FormView heading and description) and, after each edit or message,
-' the clearing of the page's error icons (as the other rule pages do, usynL.WizardPageBase.ClearError).
+' call and no file holds: the banner texts (WizardViews FormView heading and description) and, after each edit or message,
+' the clearing of the page's error icons (as the other rule pages do, WizardViews.WizardPageBase.ClearError).
 Namespace AdvancedSearchRuleWizard
 
 Partial Friend Class AdvancedSearchRulePage

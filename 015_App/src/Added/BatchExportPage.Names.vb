@@ -63,7 +63,7 @@ Namespace AdvancedSearchRuleWizard
             End Get
         End Property
 
-        ''' <summary>The navigator reads the page's buttons again (usynL.WizardPageBase.UpdateNavigation).</summary>
+        ''' <summary>The navigator reads the page's buttons again (WizardViews.WizardPageBase.UpdateNavigation).</summary>
         Private Sub RefreshNavigation()
             UpdateNavigation()
         End Sub

@@ -2,7 +2,7 @@
 ' (SearchRuleEditor.SearchRuleForm) names that no file holds: the sign-in the batch page offers for its file
 ' (IMetadataFileView, which the page implements) and the status dialog both run their work behind (017's status
 ' dialog controller under the names they call).
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The account a metadata/batch file page reads its file with.</summary>
     Public Interface IMetadataFileView

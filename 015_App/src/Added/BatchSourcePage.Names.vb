@@ -83,7 +83,7 @@ Namespace AppEnvironment
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class StatusUpdater
 

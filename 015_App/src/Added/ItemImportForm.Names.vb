@@ -158,12 +158,12 @@ Friend Module ItemImportFormNames
     End Function
 
     ''' <summary>The search address dialog's connection (HttpRequestManager.Connect with its status reporter).</summary>
-    <Extension()> Public Function ConnectToSPSite(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProcessStatusReporter) As SPWeb
+    <Extension()> Public Function ConnectToSPSite(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As WizardViews.ProcessStatusReporter) As SPWeb
         Return manager.Connect(url, fileUrl)
     End Function
 
     ''' <summary>Connects with the items editor's status reporter (its own messages show; the connection reports none).</summary>
-    <Extension()> Public Function Connect(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProcessStatusReporter) As SPWeb
+    <Extension()> Public Function Connect(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal reporter As WizardViews.ProcessStatusReporter) As SPWeb
         Return manager.Connect(url, fileUrl)
     End Function
 
@@ -178,7 +178,7 @@ Friend Module ItemImportFormNames
     End Function
 
     ''' <summary>The export-items page's connector (032 HttpRequestManager) opens the web with the page's status updater.</summary>
-    <Extension()> Public Function OpenWeb(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal updater As usynL.StatusUpdater) As SPWeb
+    <Extension()> Public Function OpenWeb(ByVal manager As HttpRequestManager, ByVal url As String, ByVal fileUrl As String, ByVal updater As WizardViews.StatusUpdater) As SPWeb
         Return manager.Connect(url, fileUrl)
     End Function
 
@@ -237,11 +237,11 @@ Friend Module ItemImportFormNames
     End Function
 
     ' --- 015 status reporter as the trial search's collector calls it ---
-    <Extension()> Public Function IsSearchWaitCancel(ByVal reporter As usynL.ProcessStatusReporter) As Boolean
+    <Extension()> Public Function IsSearchWaitCancel(ByVal reporter As WizardViews.ProcessStatusReporter) As Boolean
         Return reporter.IsCancelRequested
     End Function
 
-    <Extension()> Public Sub Reset(ByVal reporter As usynL.ProcessStatusReporter)
+    <Extension()> Public Sub Reset(ByVal reporter As WizardViews.ProcessStatusReporter)
         reporter.ResetCancel()
     End Sub
 
@@ -370,38 +370,38 @@ Friend Module ItemImportFormNames
     End Sub
 
     ' --- 015 status reporter ---
-    <Extension()> Public Sub SetBusy(ByVal reporter As usynL.ProcessStatusReporter, ByVal busy As Boolean)
+    <Extension()> Public Sub SetBusy(ByVal reporter As WizardViews.ProcessStatusReporter, ByVal busy As Boolean)
         reporter.ProgressVisible = busy
     End Sub
 
-    <Extension()> Public Sub SetIndeterminate(ByVal reporter As usynL.ProcessStatusReporter, ByVal indeterminate As Boolean)
+    <Extension()> Public Sub SetIndeterminate(ByVal reporter As WizardViews.ProcessStatusReporter, ByVal indeterminate As Boolean)
         reporter.ProgressMarquee = indeterminate
     End Sub
 
-    <Extension()> Public Sub StartProgress(ByVal reporter As usynL.ProcessStatusReporter, ByVal statusText As String)
+    <Extension()> Public Sub StartProgress(ByVal reporter As WizardViews.ProcessStatusReporter, ByVal statusText As String)
         reporter.ProgressVisible = True
         reporter.UpdateStatus(statusText)
     End Sub
 
-    <Extension()> Public Sub EnableCancel(ByVal reporter As usynL.ProcessStatusReporter, ByVal enabled As Boolean)
+    <Extension()> Public Sub EnableCancel(ByVal reporter As WizardViews.ProcessStatusReporter, ByVal enabled As Boolean)
         reporter.CancelEnabled = enabled
     End Sub
 
-    <Extension()> Public Function ProgressForm(ByVal reporter As usynL.ProcessStatusReporter) As Form
+    <Extension()> Public Function ProgressForm(ByVal reporter As WizardViews.ProcessStatusReporter) As Form
         Return reporter.Dialog
     End Function
 
-    <Extension()> Public Function ActionName(ByVal e As usynL.ActionEventArgs) As String
+    <Extension()> Public Function ActionName(ByVal e As WizardViews.ActionEventArgs) As String
         Return e.GetStatusKey()
     End Function
 
-    ''' <summary>The key of the work the status dialog runs (027's usynL.ProgressEventArgs: its process name).</summary>
+    ''' <summary>The key of the work the status dialog runs (027's WizardViews.ProgressEventArgs: its process name).</summary>
     ''' <summary>The key of the page the paged view asks for (its Next/Back).</summary>
-    <Extension()> Public Function ButtonPressed(ByVal e As usynL.ActionEventArgs) As String
+    <Extension()> Public Function ButtonPressed(ByVal e As WizardViews.ActionEventArgs) As String
         Return e.GetStatusKey()
     End Function
 
-    <Extension()> Public Function GetProcessUniqueIdentifier(ByVal e As usynL.ProgressEventArgs) As String
+    <Extension()> Public Function GetProcessUniqueIdentifier(ByVal e As WizardViews.ProgressEventArgs) As String
         Return e.ProcessName
     End Function
 
@@ -554,7 +554,7 @@ Namespace ConfigHelpers
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>
     ''' The status updater under the export-items page's names: the keyed work is raised as StatusChanged, with 027's
@@ -653,7 +653,7 @@ Namespace ActivityReports
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The status updater under the search export page's names (its work event, title, running bar, parent).</summary>
     Partial Public Class StatusUpdater
@@ -692,7 +692,7 @@ Namespace usynL
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The status reporter under the search address dialog's names (its work event, busy flag, text, progress area).</summary>
     Partial Public Class ProcessStatusReporter
@@ -775,7 +775,7 @@ Namespace SettingsStorage
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The key of the work the user cancelled.</summary>
     Public Class LoadRequestEventArgs

@@ -1,13 +1,13 @@
 ' The status reporter that the list exporter's dialogs start their work through, written from its
 ' callers (ProfileManagerForm, CredentialManagerForm, AdCredentialForm, FavoritesForm): it shows the status dialog
 ' and raises the keyed work on the dialog's worker, then reports a text and a percentage. It is the
-' usynL status dialog controller under the names these dialogs call; the dialogs of the other versions
+' WizardViews status dialog controller under the names these dialogs call; the dialogs of the other versions
 ' name the same members differently (AskForStatus/UpdateProcessStatus/QueueTask,
 ' UpdateStatusOrRefresh/StatusChanged/ThreadedTaskStarted, UpdateStatus/SetProcessTime/SetIsPrimaryMessage,
 ' UpdateSubStatus/UpdateProcessStatus/SetStatus), so each name is here.
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>Runs a keyed piece of work behind the status dialog and reports its progress.</summary>
 Public Class ProcessStatusReporter

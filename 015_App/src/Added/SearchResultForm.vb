@@ -17,7 +17,7 @@ Partial Public Class SearchResultForm
 
     Private ReadOnly taskSettings As TaskSettings
     Private ReadOnly resultsListView As New ListView()
-    Friend WithEvents processStatusUpdater As New usynL.ProcessStatusReporter(True)
+    Friend WithEvents processStatusUpdater As New WizardViews.ProcessStatusReporter(True)
     ''' <summary>True while the form waits for results; the collector drops results that arrive after.</summary>
     Friend any As Boolean
     ''' <summary>The connected source web.</summary>
@@ -64,7 +64,7 @@ Partial Public Class SearchResultForm
         End Try
     End Sub
 
-    Private Sub OnSearch(ByVal sender As Object, ByVal e As usynL.ActionEventArgs) Handles processStatusUpdater.StatusChanged
+    Private Sub OnSearch(ByVal sender As Object, ByVal e As WizardViews.ActionEventArgs) Handles processStatusUpdater.StatusChanged
         Dim collector As New SearchCollector(Me, query, remotingClient.Url, remotingClient.AssociatedSearchService.ServiceType)
         remotingClient.RequestManager.SendRequest(RequestType.CollectSearchResult, collector)
     End Sub

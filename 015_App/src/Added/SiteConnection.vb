@@ -7,14 +7,14 @@ Imports System.Windows.Forms
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>Runs the page's work behind the status dialog (ProcessStopAction) and shows its progress.</summary>
     Public Class StatusUpdater
         Inherits ProcessStatusReporter
 
         Public Event ProcessStopAction(ByVal sender As Object, ByVal e As ActionEventArgs)
-        ''' <summary>The same work under the source site page's name, with its key and argument (027's usynL.ProgressEventArgs).</summary>
+        ''' <summary>The same work under the source site page's name, with its key and argument (027's WizardViews.ProgressEventArgs).</summary>
         Public Event DoWork(ByVal sender As Object, ByVal e As ProgressEventArgs)
 
         Public Sub New(ByVal supportsCancel As Boolean)
@@ -84,7 +84,7 @@ Public Class CredentialResolver
     ''' manager (whose construction checks the request parity: the 015 files name no parity value, so the empty one
     ''' goes in and a refusal reaches the page as its error).
     ''' </summary>
-    Public Function CreateSharePointWeb(ByVal url As String, ByVal requestParity As String, ByVal updater As usynL.StatusUpdater) As SiteWebContext
+    Public Function CreateSharePointWeb(ByVal url As String, ByVal requestParity As String, ByVal updater As WizardViews.StatusUpdater) As SiteWebContext
         If updater IsNot Nothing Then updater.SetMessage(url)
         Dim manager As New HttpRequestManager(credential, requestParity, authenticationMode, provider, owner)
         Return manager.Connect(url)

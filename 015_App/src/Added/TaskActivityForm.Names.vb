@@ -9,7 +9,7 @@ Namespace ItemImport
 
         ''' <summary>Runs the activity dialog's page work behind the status dialog.</summary>
         Public Class ProcessStatusReporter
-            Inherits usynL.StatusDialogController
+            Inherits WizardViews.StatusDialogController
 
             Public Event ProcessChanged(ByVal sender As Object, ByVal e As ActionEventArgs)
             Public Event StartCancel(ByVal sender As Object, ByVal e As StartCancelEventArgs)
@@ -28,11 +28,11 @@ Namespace ItemImport
                 If Not requested Then ResetCancel()
             End Sub
 
-            Private Sub OnProcessing(ByVal sender As Object, ByVal e As usynL.ProcessingEventArgs) Handles Me.Processing
+            Private Sub OnProcessing(ByVal sender As Object, ByVal e As WizardViews.ProcessingEventArgs) Handles Me.Processing
                 RaiseEvent ProcessChanged(sender, New ActionEventArgs(e.Key, e.Argument))
             End Sub
 
-            Private Sub OnFinished(ByVal sender As Object, ByVal e As usynL.FinishedEventArgs) Handles Me.Finished
+            Private Sub OnFinished(ByVal sender As Object, ByVal e As WizardViews.FinishedEventArgs) Handles Me.Finished
                 If IsCancelRequested Then RaiseEvent StartCancel(Me, New StartCancelEventArgs())
             End Sub
 

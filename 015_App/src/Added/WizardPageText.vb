@@ -1,9 +1,9 @@
 ' The two calls by which the designer of a wizard page sets the page's banner texts, written from
 ' those designers: the description (the longer text, set before the page's name) and the title
-' (set after it). They set the usynL page's Description and Title.
+' (set after it). They set the WizardViews page's Description and Title.
 Imports System.Runtime.CompilerServices
 
-Namespace usynL
+Namespace WizardViews
 
     Friend Module WizardPageText
 

@@ -1,8 +1,8 @@
 Namespace AdvancedSearchRuleWizard
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Class AdvancedSearchRulePage
-        Inherits usynL.WizardPageBase
-        Implements usynL.IWizardPage
+        Inherits WizardViews.WizardPageBase
+        Implements WizardViews.IWizardPage
 
         'Required by the Windows Form Designer
         Private components As System.ComponentModel.IContainer

@@ -24,33 +24,33 @@ Namespace AdvancedSearchRuleWizard
 
 #Region "Navigation"
 
-        Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+        Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
             Get
                 ' Back is offered only when the navigator names a previous view.
                 Return Navigator.PreviousViewName <> String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+        Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
             Get
                 Return True
             End Get
         End Property
 
-        Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+        Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
             Get
                 ' Finish is offered only on the last page, where no next view is named.
                 Return Navigator.NextViewName = String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+        Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
             Get
                 Return Navigator.NextViewName <> String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+        Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
             Get
                 ' Going back skips validation, so the user can leave this page while it is still
                 ' empty.

@@ -10,7 +10,7 @@ Imports CredentialStore = ConfigHelpers.CredentialStore
 
 Namespace AdvancedSearchRuleWizard
 Partial Public Class BatchExportPage2
-    Implements usynL.IMetadataFileView
+    Implements WizardViews.IMetadataFileView
 
     ''' <summary>
     ''' Chooses which embedded sample ShowBatchFileSample writes to disk and then opens.
@@ -270,19 +270,19 @@ Partial Public Class BatchExportPage2
         Me.IsDirty = True
     End Sub
 
-    Public ReadOnly Property UserName As String Implements usynL.IMetadataFileView.UserName
+    Public ReadOnly Property UserName As String Implements WizardViews.IMetadataFileView.UserName
         Get
             Return m_userName
         End Get
     End Property
 
-    Public ReadOnly Property DomainName As String Implements usynL.IMetadataFileView.DomainName
+    Public ReadOnly Property DomainName As String Implements WizardViews.IMetadataFileView.DomainName
         Get
             Return m_domainName
         End Get
     End Property
 
-    Public ReadOnly Property Password As Integer Implements usynL.IMetadataFileView.Password
+    Public ReadOnly Property Password As Integer Implements WizardViews.IMetadataFileView.Password
         Get
             Return CInt(m_password)
         End Get
@@ -544,10 +544,10 @@ Partial Public Class BatchExportPage2
     End Sub
 
 #Region "GetExtractedMetadata"
-    Private WithEvents processStatusUpdater As New usynL.ProcessStatusUpdater(False)
+    Private WithEvents processStatusUpdater As New WizardViews.ProcessStatusUpdater(False)
     Private extractionSucceeded As Boolean = False
 
-    Private Sub GenerateFileMetadataInfo(ByVal sender As Object, ByVal e As usynL.ProcessStatusArgs) Handles processStatusUpdater.UserAction
+    Private Sub GenerateFileMetadataInfo(ByVal sender As Object, ByVal e As WizardViews.ProcessStatusArgs) Handles processStatusUpdater.UserAction
         ' Reset before each run so that any failure leaves it False.
         extractionSucceeded = False
         Try

@@ -1,7 +1,7 @@
 Namespace AdvancedSearchRuleWizard
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ExportItemsPage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     'Control overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

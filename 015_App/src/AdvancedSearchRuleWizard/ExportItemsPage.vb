@@ -2,8 +2,8 @@ Imports Pelvera.SPListX.Exporting.Model
 
 Namespace AdvancedSearchRuleWizard
 Public Class ExportItemsPage
-    Inherits usynL.WizardPageBase
-    Implements usynL.VIPageBase
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.VIPageBase
 
     Private taskSettings As TaskSettings
 
@@ -31,7 +31,7 @@ Public Class ExportItemsPage
     ''' <value>Sets whether user can cancel the wizard.</value>
     ''' <returns>Always returns the value as True.</returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.VIPageBase.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.VIPageBase.SupportsCancel
         Get
             Return True
         End Get
@@ -44,7 +44,7 @@ Public Class ExportItemsPage
     ''' <value>Sets whether user can finish the wizard.</value>
     ''' <returns>Returns the value based on Navigator.</returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.VIPageBase.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.VIPageBase.SupportsFinish
         Get
             ' Finish is offered only on the last page, where there is no next view.
             Return Navigator.NextViewName = String.Empty
@@ -58,7 +58,7 @@ Public Class ExportItemsPage
     ''' <value>Sets whether user can return to the previous page</value>
     ''' <returns>Returns the value based on Navigator.</returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.VIPageBase.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.VIPageBase.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
@@ -71,7 +71,7 @@ Public Class ExportItemsPage
     ''' <value>Sets whether user can move to the next page</value>
     ''' <returns>Returns the value based on Navigator.</returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.VIPageBase.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.VIPageBase.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
@@ -84,7 +84,7 @@ Public Class ExportItemsPage
     ''' <value>Sets whether Previous page validation is must</value>
     ''' <returns>Always returns the value as False.</returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.VIPageBase.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.VIPageBase.ValidateOnBack
         Get
             Return False
         End Get

@@ -2,7 +2,7 @@ Imports Pelvera.SPListX.Exporting.Model
 
 Namespace AdvancedSearchRuleWizard
 Partial Friend Class ExportOptionsPage
-	Implements usynL.IWizardPage
+	Implements WizardViews.IWizardPage
 
 	Private _taskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
 	Private _metadataOptions As Pelvera.SPListX.Exporting.Model.MetadataOptions
@@ -16,32 +16,32 @@ Partial Friend Class ExportOptionsPage
 		Me.InitializeComponent()
 	End Sub
 
-	Public ReadOnly Property SupportsCancel () As Boolean Implements usynL.IWizardPage.SupportsCancel
+	Public ReadOnly Property SupportsCancel () As Boolean Implements WizardViews.IWizardPage.SupportsCancel
 		Get
 			Return True
 		End Get
 	End Property
 
-	Public ReadOnly Property SupportsFinish () As Boolean Implements usynL.IWizardPage.SupportsFinish
+	Public ReadOnly Property SupportsFinish () As Boolean Implements WizardViews.IWizardPage.SupportsFinish
 		Get
 			' Finish is offered only when no page follows this one.
 			Return (Navigator.NextViewName = String.Empty)
 		End Get
 	End Property
 
-	Public ReadOnly Property SupportsBack () As Boolean Implements usynL.IWizardPage.SupportsBack
+	Public ReadOnly Property SupportsBack () As Boolean Implements WizardViews.IWizardPage.SupportsBack
 		Get
 			Return (Navigator.PreviousViewName <> String.Empty)
 		End Get
 	End Property
 
-	Public ReadOnly Property SupportsNext () As Boolean Implements usynL.IWizardPage.SupportsNext
+	Public ReadOnly Property SupportsNext () As Boolean Implements WizardViews.IWizardPage.SupportsNext
 		Get
 			Return (Navigator.NextViewName <> String.Empty)
 		End Get
 	End Property
 
-	Public ReadOnly Property ValidateOnBack () As Boolean Implements usynL.IWizardPage.ValidateOnBack
+	Public ReadOnly Property ValidateOnBack () As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
 		Get
 			Return False
 		End Get

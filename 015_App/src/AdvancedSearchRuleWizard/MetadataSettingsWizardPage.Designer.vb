@@ -1,7 +1,7 @@
 Namespace AdvancedSearchRuleWizard
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MetadataSettingsWizardPage
-    Inherits Global.usynL.WizardPageBase
+    Inherits Global.WizardViews.WizardPageBase
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer

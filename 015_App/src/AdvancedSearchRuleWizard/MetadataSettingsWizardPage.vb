@@ -5,7 +5,7 @@ Imports Pelvera.SPListX.Exporting.Model
 
 Namespace AdvancedSearchRuleWizard
 Partial Public Class MetadataSettingsWizardPage
-    Implements Global.usynL.ISupportCustomization
+    Implements Global.WizardViews.ISupportCustomization
 
     Private currentTaskSettings As TaskSettings    ' Configuration settings of shortcut menu item
 
@@ -37,7 +37,7 @@ Partial Public Class MetadataSettingsWizardPage
     ''' <summary>
     ''' Gets the Cancel control state.
     ''' </summary>
-    Public ReadOnly Property SupportsCancel() As Boolean Implements Global.usynL.ISupportCustomization.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements Global.WizardViews.ISupportCustomization.SupportsCancel
         Get
             Return True
         End Get
@@ -46,7 +46,7 @@ Partial Public Class MetadataSettingsWizardPage
     ''' <summary>
     ''' Gets the Finish control state.
     ''' </summary>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements Global.usynL.ISupportCustomization.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements Global.WizardViews.ISupportCustomization.SupportsFinish
         Get
             ' Finish is offered only on the last page, where there is no next view.
             Return (Navigator.NextViewName = String.Empty)
@@ -56,7 +56,7 @@ Partial Public Class MetadataSettingsWizardPage
     ''' <summary>
     ''' Gets the back control state.
     ''' </summary>
-    Public ReadOnly Property SupportsBack() As Boolean Implements Global.usynL.ISupportCustomization.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements Global.WizardViews.ISupportCustomization.SupportsBack
         Get
             Return (Not (Navigator.PreviousViewName = String.Empty))
         End Get
@@ -65,7 +65,7 @@ Partial Public Class MetadataSettingsWizardPage
     ''' <summary>
     ''' Gets the next control state.
     ''' </summary>
-    Public ReadOnly Property SupportsNext() As Boolean Implements Global.usynL.ISupportCustomization.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements Global.WizardViews.ISupportCustomization.SupportsNext
         Get
             Return (Not (Navigator.NextViewName = String.Empty))
         End Get
@@ -74,7 +74,7 @@ Partial Public Class MetadataSettingsWizardPage
     ''' <summary>
     ''' Gets the ValidateOnBack property value.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements Global.usynL.ISupportCustomization.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements Global.WizardViews.ISupportCustomization.ValidateOnBack
         Get
             Return False
         End Get
@@ -275,7 +275,7 @@ Partial Public Class MetadataSettingsWizardPage
     End Sub
 
     Private Sub AlternateHeaderTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim alternateHeaderForm As Global.usynL.WizardState = Nothing
+        Dim alternateHeaderForm As Global.WizardViews.WizardState = Nothing
     
     End Sub
     Private Sub SelectSubsiteTreeWhenColumnSelectionChanges(ByVal sender As Object, ByVal e As EventArgs)

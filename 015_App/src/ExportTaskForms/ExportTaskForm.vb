@@ -12,7 +12,7 @@ Namespace ExportTaskForms
     ''' pages edit one shared settings object.
     ''' </summary>
     Public Class ExportTaskForm
-        Inherits usynL.FormViewBase
+        Inherits WizardViews.FormViewBase
         Implements IExportTaskContext
 
         Private bjq As Pelvera.SPListX.Exporting.Model.TaskSettings
@@ -76,9 +76,9 @@ Namespace ExportTaskForms
         ''' <summary>
         ''' Every name placed in ViewOrder needs a Case here. A name with no match returns Nothing.
         ''' </summary>
-        Protected Overrides Function CreateFormView(viewName As String) As usynL.FormView
+        Protected Overrides Function CreateFormView(viewName As String) As WizardViews.FormView
 
-            Dim form As usynL.FormView = Nothing
+            Dim form As WizardViews.FormView = Nothing
             Select Case viewName
                 Case StringTable.DecodeAt126562Len28()
                     form = New ExportFormView1(viewName, bjq)
@@ -126,44 +126,44 @@ Namespace ExportTaskForms
                     Case StringTable.DecodeAt126562Len28()
                         Validate()
                         If Pages.ContainsKey(StringTable.EncodedText14()) Then
-                            CType(Pages(StringTable.EncodedText14()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.EncodedText14()), WizardViews.FormView).SetValidated(False)
                         End If
                         If Pages.ContainsKey(StringTable.EncodedText15()) Then
-                            CType(Pages(StringTable.EncodedText15()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.EncodedText15()), WizardViews.FormView).SetValidated(False)
                         End If
                         If Pages.ContainsKey(StringTable.EncodedText18()) Then
-                            CType(Pages(StringTable.EncodedText18()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.EncodedText18()), WizardViews.FormView).SetValidated(False)
                         End If
                         If Pages.ContainsKey(StringTable.EncodedText13()) Then
-                            CType(Pages(StringTable.EncodedText13()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.EncodedText13()), WizardViews.FormView).SetValidated(False)
                         End If
                         If Pages.ContainsKey(StringTable.EncodedText10()) Then
-                            CType(Pages(StringTable.EncodedText10()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.EncodedText10()), WizardViews.FormView).SetValidated(False)
                         End If
                         If Pages.ContainsKey(StringTable.EncodedText16()) Then
-                            CType(Pages(StringTable.EncodedText16()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.EncodedText16()), WizardViews.FormView).SetValidated(False)
                         End If
                         If Pages.ContainsKey(StringTable.EncodedText09()) Then
-                            CType(Pages(StringTable.EncodedText09()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.EncodedText09()), WizardViews.FormView).SetValidated(False)
                         End If
                         If Pages.ContainsKey(StringTable.DecodeAt77890Len30()) Then
-                            CType(Pages(StringTable.DecodeAt77890Len30()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.DecodeAt77890Len30()), WizardViews.FormView).SetValidated(False)
                         End If
                         If Pages.ContainsKey(StringTable.EncodedText12()) Then
-                            CType(Pages(StringTable.EncodedText12()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.EncodedText12()), WizardViews.FormView).SetValidated(False)
                         End If
                         If Pages.ContainsKey(StringTable.DecodeString140()) Then
-                            CType(Pages(StringTable.DecodeString140()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.DecodeString140()), WizardViews.FormView).SetValidated(False)
                         End If
                     ' Changes on these two pages only invalidate the final GetTableText018 page.
                     Case StringTable.EncodedText14(), StringTable.EncodedText17()
                         If Pages.ContainsKey(StringTable.GetTableText018()) Then
-                            CType(Pages(StringTable.GetTableText018()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.GetTableText018()), WizardViews.FormView).SetValidated(False)
                         End If
                     ' Changes on the DestinationView page only invalidate the EncodedText18 page.
                     Case StringTable.EncodedText09()
                         If Pages.ContainsKey(StringTable.EncodedText18()) Then
-                            CType(Pages(StringTable.EncodedText18()), usynL.FormView).SetValidated(False)
+                            CType(Pages(StringTable.EncodedText18()), WizardViews.FormView).SetValidated(False)
                         End If
                 End Select
             End If
@@ -208,7 +208,7 @@ Namespace ExportTaskForms
                     ViewOrder.Remove(StringTable.DecodeAt77890Len30())
                 End If
                 If Pages.ContainsKey(StringTable.DecodeAt77890Len30()) Then
-                    Dim metadataPage As usynL.FormView = CType(Pages(StringTable.DecodeAt77890Len30()), usynL.FormView)
+                    Dim metadataPage As WizardViews.FormView = CType(Pages(StringTable.DecodeAt77890Len30()), WizardViews.FormView)
                     Pages.Remove(StringTable.DecodeAt77890Len30())
                     metadataPage.Dispose()
                 End If
@@ -216,7 +216,7 @@ Namespace ExportTaskForms
                     ViewOrder.Remove(StringTable.DecodeString140())
                 End If
                 If Pages.ContainsKey(StringTable.DecodeString140()) Then
-                    Dim archivePage As usynL.FormView = CType(Pages(StringTable.DecodeString140()), usynL.FormView)
+                    Dim archivePage As WizardViews.FormView = CType(Pages(StringTable.DecodeString140()), WizardViews.FormView)
                     Pages.Remove(StringTable.DecodeString140())
                     archivePage.Dispose()
                 End If
@@ -224,7 +224,7 @@ Namespace ExportTaskForms
                     ViewOrder.Remove(StringTable.EncodedText10())
                 End If
                 If Pages.ContainsKey(StringTable.EncodedText10()) Then
-                    Dim optionsPage As usynL.FormView = CType(Pages(StringTable.EncodedText10()), usynL.FormView)
+                    Dim optionsPage As WizardViews.FormView = CType(Pages(StringTable.EncodedText10()), WizardViews.FormView)
                     Pages.Remove(StringTable.EncodedText10())
                     optionsPage.Dispose()
                 End If
@@ -276,7 +276,7 @@ Namespace ExportTaskForms
                     ViewOrder.Remove(StringTable.EncodedText12())
                 End If
                 If Pages.ContainsKey(StringTable.EncodedText12()) Then
-                    Dim filePage As usynL.FormView = CType(Pages(StringTable.EncodedText12()), usynL.FormView)
+                    Dim filePage As WizardViews.FormView = CType(Pages(StringTable.EncodedText12()), WizardViews.FormView)
                     Pages.Remove(StringTable.EncodedText12())
                     filePage.Dispose()
                 End If
@@ -284,7 +284,7 @@ Namespace ExportTaskForms
                     ViewOrder.Remove(StringTable.EncodedText18())
                 End If
                 If Pages.ContainsKey(StringTable.EncodedText18()) Then
-                    Dim fileViewPage As usynL.FormView = CType(Pages(StringTable.EncodedText18()), usynL.FormView)
+                    Dim fileViewPage As WizardViews.FormView = CType(Pages(StringTable.EncodedText18()), WizardViews.FormView)
                     Pages.Remove(StringTable.EncodedText18())
                     fileViewPage.Dispose()
                 End If
@@ -292,7 +292,7 @@ Namespace ExportTaskForms
                     ViewOrder.Remove(StringTable.EncodedText13())
                 End If
                 If Pages.ContainsKey(StringTable.EncodedText13()) Then
-                    Dim compressionPage As usynL.FormView = CType(Pages(StringTable.EncodedText13()), usynL.FormView)
+                    Dim compressionPage As WizardViews.FormView = CType(Pages(StringTable.EncodedText13()), WizardViews.FormView)
                     Pages.Remove(StringTable.EncodedText13())
                     compressionPage.Dispose()
                 End If

@@ -7,7 +7,7 @@ Namespace ExportTaskForms
 ''' Wizard host for an export task. Every page shares the single TaskSettings instance passed in, so
 ''' a change made on one page is seen by the others.
 ''' </summary>
-Public Class ExportTaskView : Inherits usynL.FormViewBase : Implements IExportTaskContext
+Public Class ExportTaskView : Inherits WizardViews.FormViewBase : Implements IExportTaskContext
 
     Private m_TaskSettings As TaskSettings
 
@@ -68,7 +68,7 @@ Public Class ExportTaskView : Inherits usynL.FormViewBase : Implements IExportTa
     ''' One case for each name in TasksList. An unmatched name returns Nothing, so a new page needs
     ''' both a TasksList entry and a case here.
     ''' </summary>
-    Protected Overrides Function CreateFormView(viewName As String) As usynL.FormView
+    Protected Overrides Function CreateFormView(viewName As String) As WizardViews.FormView
         Select Case viewName
             Case StringTable.DecodeAt126562Len28()
                 Return New ExportFormView1(viewName, m_TaskSettings)
@@ -112,56 +112,56 @@ Public Class ExportTaskView : Inherits usynL.FormViewBase : Implements IExportTa
                     ' disposed before the checks below, and no disposed page is rechecked.
                     Validate()
                     If GetWindowsList.ContainsKey(StringTable.EncodedText18()) Then
-                        CType(GetWindowsList(StringTable.EncodedText18()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText18()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.EncodedText09()) Then
-                        CType(GetWindowsList(StringTable.EncodedText09()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText09()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.DecodeAt77890Len30()) Then
-                        CType(GetWindowsList(StringTable.DecodeAt77890Len30()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.DecodeAt77890Len30()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.EncodedText10()) Then
-                        CType(GetWindowsList(StringTable.EncodedText10()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText10()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.GetViewNameText()) Then
-                        CType(GetWindowsList(StringTable.GetViewNameText()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.GetViewNameText()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.EncodedText13()) Then
-                        CType(GetWindowsList(StringTable.EncodedText13()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText13()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.EncodedText12()) Then
-                        CType(GetWindowsList(StringTable.EncodedText12()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText12()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.DecodeString140()) Then
-                        CType(GetWindowsList(StringTable.DecodeString140()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.DecodeString140()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.EncodedText16()) Then
-                        CType(GetWindowsList(StringTable.EncodedText16()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText16()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.EncodedText19()) Then
-                        CType(GetWindowsList(StringTable.EncodedText19()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText19()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.EncodedText20()) Then
-                        CType(GetWindowsList(StringTable.EncodedText20()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText20()), WizardViews.FormView).ValidateView(False)
                     End If
                 Case StringTable.EncodedText20()
                     If GetWindowsList.ContainsKey(StringTable.EncodedText19()) Then
-                        CType(GetWindowsList(StringTable.EncodedText19()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText19()), WizardViews.FormView).ValidateView(False)
                     End If
                     If GetWindowsList.ContainsKey(StringTable.GetTableText018()) Then
-                        CType(GetWindowsList(StringTable.GetTableText018()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.GetTableText018()), WizardViews.FormView).ValidateView(False)
                     End If
                 Case StringTable.EncodedText09()
                     If GetWindowsList.ContainsKey(StringTable.GetViewNameText()) Then
-                        CType(GetWindowsList(StringTable.GetViewNameText()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.GetViewNameText()), WizardViews.FormView).ValidateView(False)
                     End If
                 Case StringTable.EncodedText19()
                     If GetWindowsList.ContainsKey(StringTable.EncodedText18()) Then
-                        CType(GetWindowsList(StringTable.EncodedText18()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.EncodedText18()), WizardViews.FormView).ValidateView(False)
                     End If
                 Case StringTable.EncodedText18()
                     If GetWindowsList.ContainsKey(StringTable.DecodeString140()) Then
-                        CType(GetWindowsList(StringTable.DecodeString140()), usynL.FormView).ValidateView(False)
+                        CType(GetWindowsList(StringTable.DecodeString140()), WizardViews.FormView).ValidateView(False)
                     End If
             End Select
         End If
@@ -221,7 +221,7 @@ Public Class ExportTaskView : Inherits usynL.FormViewBase : Implements IExportTa
                 TasksList.Remove(StringTable.DecodeString140())
             End If
             If GetWindowsList.ContainsKey(StringTable.DecodeString140()) Then
-                Dim component As usynL.FormView = CType(GetWindowsList(StringTable.DecodeString140()), usynL.FormView)
+                Dim component As WizardViews.FormView = CType(GetWindowsList(StringTable.DecodeString140()), WizardViews.FormView)
                 GetWindowsList.Remove(StringTable.DecodeString140())
                 component.Dispose()
             End If
@@ -230,7 +230,7 @@ Public Class ExportTaskView : Inherits usynL.FormViewBase : Implements IExportTa
                 TasksList.Remove(StringTable.EncodedText10())
             End If
             If GetWindowsList.ContainsKey(StringTable.EncodedText10()) Then
-                Dim component As usynL.FormView = CType(GetWindowsList(StringTable.EncodedText10()), usynL.FormView)
+                Dim component As WizardViews.FormView = CType(GetWindowsList(StringTable.EncodedText10()), WizardViews.FormView)
                 GetWindowsList.Remove(StringTable.EncodedText10())
                 component.Dispose()
             End If
@@ -279,7 +279,7 @@ Public Class ExportTaskView : Inherits usynL.FormViewBase : Implements IExportTa
                 TasksList.Remove(StringTable.EncodedText12())
             End If
             If GetWindowsList.ContainsKey(StringTable.EncodedText12()) Then
-                Dim component As usynL.FormView = CType(GetWindowsList(StringTable.EncodedText12()), usynL.FormView)
+                Dim component As WizardViews.FormView = CType(GetWindowsList(StringTable.EncodedText12()), WizardViews.FormView)
                 GetWindowsList.Remove(StringTable.EncodedText12())
                 component.Dispose()
             End If
@@ -287,7 +287,7 @@ Public Class ExportTaskView : Inherits usynL.FormViewBase : Implements IExportTa
                 TasksList.Remove(StringTable.GetViewNameText())
             End If
             If GetWindowsList.ContainsKey(StringTable.GetViewNameText()) Then
-                Dim component As usynL.FormView = CType(GetWindowsList(StringTable.GetViewNameText()), usynL.FormView)
+                Dim component As WizardViews.FormView = CType(GetWindowsList(StringTable.GetViewNameText()), WizardViews.FormView)
                 GetWindowsList.Remove(StringTable.GetViewNameText())
                 component.Dispose()
             End If
@@ -295,7 +295,7 @@ Public Class ExportTaskView : Inherits usynL.FormViewBase : Implements IExportTa
                 TasksList.Remove(StringTable.EncodedText13())
             End If
             If GetWindowsList.ContainsKey(StringTable.EncodedText13()) Then
-                Dim component As usynL.FormView = CType(GetWindowsList(StringTable.EncodedText13()), usynL.FormView)
+                Dim component As WizardViews.FormView = CType(GetWindowsList(StringTable.EncodedText13()), WizardViews.FormView)
                 GetWindowsList.Remove(StringTable.EncodedText13())
                 component.Dispose()
             End If

@@ -1,4 +1,4 @@
-Imports usynL
+Imports WizardViews
 Imports Pelvera.SPListX.Exporting.Model
 Imports System.Net
 Imports System.Windows.Forms

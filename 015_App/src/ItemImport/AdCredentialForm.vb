@@ -7,7 +7,7 @@ Imports System.Net
 
 Namespace ItemImport
 Public Class AdCredentialForm
-    Private WithEvents processStatusUpdater As New usynL.ProcessStatusReporter(False)
+    Private WithEvents processStatusUpdater As New WizardViews.ProcessStatusReporter(False)
     Private currentCredential As New ADCredentialsInformaitons
 
 

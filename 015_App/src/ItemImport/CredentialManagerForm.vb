@@ -14,7 +14,7 @@ Public Class CredentialManagerForm
     ''' Its StatusChanged event is handled by UpdateClassContext, which treats certain status
     ''' messages as commands to reload or delete.
     ''' </summary>
-    Private WithEvents processStatusUpdater As New usynL.ProcessStatusReporter(False)
+    Private WithEvents processStatusUpdater As New WizardViews.ProcessStatusReporter(False)
 
     ''' <summary>
     ''' Replaced from the settings file on every load and delete, so the file is what counts, not
@@ -111,7 +111,7 @@ Public Class CredentialManagerForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub UpdateClassContext(ByVal sender As Object, ByVal e As usynL.ActionEventArgs) Handles processStatusUpdater.StatusChanged
+    Private Sub UpdateClassContext(ByVal sender As Object, ByVal e As WizardViews.ActionEventArgs) Handles processStatusUpdater.StatusChanged
         '' Update the class process
         Select Case e.GetMessage()
             ' Select Case matches on the message text. A message that matches no Case is ignored.

@@ -13,7 +13,7 @@ Partial Public Class ItemImportForm
 
     'Credential
 
-    Private WithEvents processStatusUpdater As usynL.ProcessStatusReporter
+    Private WithEvents processStatusUpdater As WizardViews.ProcessStatusReporter
 #End Region
 
 #Region "Item Grid Selection Event Handlers"

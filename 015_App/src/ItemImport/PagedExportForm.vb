@@ -22,7 +22,7 @@ Public Class PagedExportForm
 #End Region
 
 #Region "Event Receivers"
-    Private WithEvents processStatusUpdater As New usynL.ProcessStatusReporter(True)
+    Private WithEvents processStatusUpdater As New WizardViews.ProcessStatusReporter(True)
 #End Region
 
 #Region "Properties"
@@ -136,11 +136,11 @@ Public Class PagedExportForm
         Me.processStatusUpdater.UpdateStatus(Me, StringTable.DecodeAt12562Len10(), Nothing)
     End Sub
 
-    Private Sub processStatus(ByVal sender As Object, ByVal e As usynL.LoadRequestEventArgs) Handles processStatusUpdater.UserCancelled
+    Private Sub processStatus(ByVal sender As Object, ByVal e As WizardViews.LoadRequestEventArgs) Handles processStatusUpdater.UserCancelled
         isCanceled = True
     End Sub
 
-    Private Sub ShowMetaDetails(ByVal sender As Object, ByVal e As usynL.ActionEventArgs) Handles processStatusUpdater.WorkPerformed
+    Private Sub ShowMetaDetails(ByVal sender As Object, ByVal e As WizardViews.ActionEventArgs) Handles processStatusUpdater.WorkPerformed
 
         Dim cnt As Integer = 0
         Dim loopCount As Double = 1000

@@ -207,6 +207,6 @@ Partial Class TaskWizardForm
     Private WithEvents BackButton As System.Windows.Forms.Button
     Private WithEvents NavigationPanel As System.Windows.Forms.Panel
     Friend WithEvents TaskLogo As System.Windows.Forms.PictureBox
-    Friend WithEvents Navigator As usynL.FormViewBase
+    Friend WithEvents Navigator As WizardViews.FormViewBase
 End Class
 End Namespace

@@ -79,15 +79,15 @@ Public Class TaskWizardForm
         Navigator.LoadSettings()
     End Sub
 
-    Private Sub Navigator_StepChanged(ByVal sender As Object, ByVal e As usynL.StepChangedEventArgs) Handles Navigator.StepChanged
+    Private Sub Navigator_StepChanged(ByVal sender As Object, ByVal e As WizardViews.StepChangedEventArgs) Handles Navigator.StepChanged
 
         BannerTitleLabel.Text = e.TitleText
         BannerDescriptionLabel.Text = e.DescriptionText
 
-        Dim control As usynL.WizardView
+        Dim control As WizardViews.WizardView
         ' With no page control, only Cancel stays enabled.
         If Not e.Control Is Nothing Then
-            Dim navController As usynL.IWizardNavigation = e.Control
+            Dim navController As WizardViews.IWizardNavigation = e.Control
             FinishButton.Enabled = navController.SupportsFinish
             TaskCancelButton.Enabled = navController.SupportsCancel
             BackButton.Enabled = navController.SupportsBack
@@ -99,7 +99,7 @@ Public Class TaskWizardForm
             TaskCancelButton.Enabled = True
         End If
 
-        control = CType(e.Control, usynL.WizardView)
+        control = CType(e.Control, WizardViews.WizardView)
         ' On these views Enter no longer presses Next.
         Select Case control.ViewName
             Case StringTable.EncodedText18(), _

@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class WizardPageBase
 

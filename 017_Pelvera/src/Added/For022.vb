@@ -29,7 +29,7 @@ Namespace Pelvera.Windows.Application.UI
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class WizardPageBase
 

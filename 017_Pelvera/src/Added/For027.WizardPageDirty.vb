@@ -12,7 +12,7 @@ Partial Public Class WizardPageBase
 
     ''' <summary>
     ''' MarkDirty(True), as 027's navigator set PageSets/DocumentSourceWizard calls it where its twins call Dirty(True).
-    ''' (usynL.FormView's MarkDirty(showErrors), the recheck 015's navigators call on their FormView pages, is another.)
+    ''' (WizardViews.FormView's MarkDirty(showErrors), the recheck 015's navigators call on their FormView pages, is another.)
     ''' </summary>
     Public Shadows Sub MarkDirty(ByVal value As Boolean)
         Dirty(value)

@@ -1,9 +1,9 @@
-' Part 039's publish wizard (TaskWizards/TaskWizardForm) asks usynL.WizardView for the names of the pages on which Enter
-' must not press Next; its navigator base (039 Added/usynL.ExportViewBase.vb) derives from FormViewNavigator, whose
+' Part 039's publish wizard (TaskWizards/TaskWizardForm) asks WizardViews.WizardView for the names of the pages on which Enter
+' must not press Next; its navigator base (039 Added/WizardViews.ExportViewBase.vb) derives from FormViewNavigator, whose
 ' CreatePage is Friend, and hands those names in.
 <Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Pelvera.XPlica.UI")>
 
-Namespace usynL
+Namespace WizardViews
 
 Partial Public Class WizardView
 

@@ -1,6 +1,6 @@
 ' The banner setters under the names 039's publish wizard pages (ExportWizard MappingTemplatesPage,
-' UI.Export.IncludeMetaData's SharePointColumnsPage) call on usynL's page base: its title and description.
-Namespace usynL
+' UI.Export.IncludeMetaData's SharePointColumnsPage) call on WizardViews's page base: its title and description.
+Namespace WizardViews
 
 Partial Public Class WizardPageBase
 

@@ -1,6 +1,6 @@
 ' The help topic under the name 039's export template wizard page (ExportTemplateWizard TemplateSettingsPage) sets in
 ' its designer: the page's help string.
-Namespace usynL
+Namespace WizardViews
 
 Partial Public Class WizardPageBase
 

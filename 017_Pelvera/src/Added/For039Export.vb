@@ -42,10 +42,10 @@ End Class
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
-''' The page helpers under the names that part 039's ExportWizard pages call on usynL.WizardPageBase: the banner title
+''' The page helpers under the names that part 039's ExportWizard pages call on WizardViews.WizardPageBase: the banner title
 ''' (HeaderTitle), the page's help text (WhatsThisText), an error shown beside a control with its caption, and the
 ''' navigator told that the page's state changed (RaiseItemChanged).
 ''' </summary>
@@ -159,7 +159,7 @@ End Class
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' The page's key and footer text as the export wizards' designers set them, and the navigator told that the page's
@@ -197,7 +197,7 @@ End Class
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' The status line a page shows while it works, through the page interface (039's metadata lookup page implements it;
@@ -224,7 +224,7 @@ End Class
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' The publish wizard's site pages: an entry's error shown beside it (message first, then the caption) and cleared when
@@ -244,7 +244,7 @@ End Class
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>The publish wizard's destination page: its subtitle as its designer sets it, and its errors cleared.</summary>
 Partial Public Class WizardPageBase
@@ -279,7 +279,7 @@ End Class
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>The publish wizard's date page tells the navigator that its settings changed.</summary>
 Partial Public Class WizardPageBase

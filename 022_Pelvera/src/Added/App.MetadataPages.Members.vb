@@ -1,5 +1,5 @@
 ' What the account page App/MetadataPages/CredentialsWizardPage calls and no file of the first commit holds, under
-' the names it calls (the page sits on usynL.WizardPageBase and 023's TaskSettings.DestinationSite):
+' the names it calls (the page sits on WizardViews.WizardPageBase and 023's TaskSettings.DestinationSite):
 ' - the page's banner and buttons: SetCaption = SetHeaderText, SetDescription = PageDescription, RefreshNavigation =
 '   RefreshButtons, WarningDialog = ShowWarning (the control marked with the page's error icon and the message shown);
 ' - AppHost.CredentialStore: the stored accounts (Added/AppHost.CredentialStore.vb, shared with 039's pages);

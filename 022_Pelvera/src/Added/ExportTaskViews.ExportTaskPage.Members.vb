@@ -18,7 +18,7 @@
 '   the grid writer's Open (= the built GridViewLoadHandler.OnPrepare: lock painting, clear rows, size columns);
 ' - nxZDiZ.j8osm: the runner whose data sets the loaders read (023's nxZDiZ/j8osm*.cs, out of the build, is
 '   TaskRunnerCore renamed: this class joins the names the page calls to the engine TaskRunnerCore);
-' - the progress window's members under the names the page calls (027's usynL.BackgroundTask has the same names);
+' - the progress window's members under the names the page calls (027's WizardViews.BackgroundTask has the same names);
 ' - AppHost.WindowRedrawLock.__n7a91232eaadbc23fdccf0215 = 027's Contracts.GridHelper (the column widths);
 ' - the string table MessageText's members: placeholders (their own names); bxo and bxq, which the page calls with
 '   parentheses, are functions in ScheduleTaskUi.DestinationSite.vb (its designer reads them without).

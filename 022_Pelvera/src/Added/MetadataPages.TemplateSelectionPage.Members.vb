@@ -1,9 +1,9 @@
 ' What the template page of the export-task wizard (App/MetadataPages/TemplateSelectionPage) names and no file holds:
-' - the start event of its runner (usynL.BackgroundTaskRunner, Added/ScheduleTaskUi.DestinationSite.vb) under the name
+' - the start event of its runner (WizardViews.BackgroundTaskRunner, Added/ScheduleTaskUi.DestinationSite.vb) under the name
 '   the page handles;
 ' - its string table UiStrings (hidden: placeholders, their own names).
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class BackgroundTaskRunner
 

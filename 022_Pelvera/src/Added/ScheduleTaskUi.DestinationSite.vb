@@ -1,6 +1,6 @@
 ' What the destination page of the export-task wizard (ScheduleTaskUi/DestinationSitePage) calls and no file of the
 ' first commit holds, written from its calls or joined to the built classes that do the same under other names:
-' - usynL.BackgroundTaskRunner / TaskEventArgs: 027's usynL.BackgroundTask (017's ProcessStatusUpdater) and its
+' - WizardViews.BackgroundTaskRunner / TaskEventArgs: 027's WizardViews.BackgroundTask (017's ProcessStatusUpdater) and its
 '   ProgressEventArgs, with the start event under the name the page handles;
 ' - __n8831e52a606fea458d2c00e5.__n5c33da6c697bf53fb91bfc94: 027's ConnectionTypes.ClientConnection (032's
 '   HttpRequestManager), whose connect hands out the connected web as __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
@@ -24,7 +24,7 @@ Imports RemoteSite = __n9571a7e38acef1757c493517.__na657a6fa8c5435c9bef2a193
 Imports RemoteListItem = __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4
 Imports UpdatingTaskSettings = Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>027's BackgroundTask: the named process runs in the handler of __n4d67b17de1577b660ee133bb.</summary>
     Public Class BackgroundTaskRunner

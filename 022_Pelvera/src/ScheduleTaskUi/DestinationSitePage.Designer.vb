@@ -3,7 +3,7 @@ Imports App.MetadataPages
 Namespace ScheduleTaskUi
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class DestinationSitePage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  

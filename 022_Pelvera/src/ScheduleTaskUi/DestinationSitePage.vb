@@ -3,8 +3,8 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 
 Namespace ScheduleTaskUi
 Public Class DestinationSitePage
-    Inherits usynL.WizardPageBase
-    Implements usynL.__nd37c6febecba7c9bded4ecf5
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
 
 #Region " Variable Declaration "
 
@@ -16,7 +16,7 @@ Public Class DestinationSitePage
     Dim browseDialog As New c.BrowseDialog
     Dim userName As String
     Dim listNameValue As String
-    Private WithEvents taskRunner As New usynL.BackgroundTaskRunner(False)
+    Private WithEvents taskRunner As New WizardViews.BackgroundTaskRunner(False)
     Dim credentials As System.Net.ICredentials
     Dim itemCountValue As Object
     ''' <summary>
@@ -356,7 +356,7 @@ Public Class DestinationSitePage
 #End Region
 
 #Region "Method - Target Connection Setup - Preparation"
-    Private Sub TaskRunner_Work(ByVal sender As Object, ByVal e As usynL.TaskEventArgs) Handles taskRunner.__n4d67b17de1577b660ee133bb
+    Private Sub TaskRunner_Work(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles taskRunner.__n4d67b17de1577b660ee133bb
 
         Dim taskName As String
 
@@ -435,7 +435,7 @@ Public Class DestinationSitePage
     Private Sub StartTask(ByVal selAllListLib As TreeNode, ByVal str As String)
         ' Assigning a runner to this WithEvents field wires TaskRunner_Work to it through the
         ' Handles clause. Setting the field to Nothing afterwards detaches it again.
-        taskRunner = New usynL.BackgroundTaskRunner(False)
+        taskRunner = New WizardViews.BackgroundTaskRunner(False)
         Me.Refresh()
         taskRunner.__n8ac99317c1eaf9a81127e756(Me, str, selAllListLib)
         taskRunner = Nothing

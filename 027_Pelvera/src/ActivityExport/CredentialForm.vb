@@ -6,9 +6,9 @@ Partial Public Class CredentialForm
     Inherits System.Windows.Forms.Form
     Implements ApplicationHost.IDataEntryForm, ApplicationHost.IGroupedListForm, ApplicationHost.IItemsPane, ApplicationHost.IEditableForm
 
-    Private WithEvents ProgressTracker As usynL.BackgroundTask
+    Private WithEvents ProgressTracker As WizardViews.BackgroundTask
 
-    Private Sub OnProgressChanged(ByVal sender As Object, ByVal args As usynL.ProgressEventArgs) Handles ProgressTracker.ProgressChanged
+    Private Sub OnProgressChanged(ByVal sender As Object, ByVal args As WizardViews.ProgressEventArgs) Handles ProgressTracker.ProgressChanged
         ' Task results arrive here by task name. For LoadItemsTask, element 0 True means refresh
         ' only. False passes elements 1 to 5 to PopulateItems and then creates any missing default
         ' and template mapping files.

@@ -7,7 +7,7 @@
 '   IgnoreCheckedOutFiles (the twin's automatic check-out box is its inverse, as this page's prompt box is), the
 '   checked-out options under the page's names (CheckedOutBySameUser = the object's configured account, NotChange =
 '   skip, SelectAnotherUser = the owning directory account), SelectAnothervalue = overwrite;
-' - usynL.FieldEditorDialog: 017's macro field editor (MacroBuilderDialog: the same constructor – title, text, fields)
+' - WizardViews.FieldEditorDialog: 017's macro field editor (MacroBuilderDialog: the same constructor – title, text, fields)
 '   under the names the page calls; MacroFieldParenthesis.SquaredOpenCloseMacroFieldParenthesis = SquareBrackets (017);
 ' - the page's SetPageChanged (SetDirty), LogManager.GetInstance (the error log).
 Namespace SourceModels
@@ -71,7 +71,7 @@ Namespace ApplicationHost
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The macro field editor: 017's MacroBuilderDialog under the names the other version's pages call.</summary>
     Public Class FieldEditorDialog

@@ -5,7 +5,7 @@
 '   panel then shows the status read-only, as CheckOutOptionsPage does with IsReadOnly); GetExecutingUser() = the
 '   account the task works under (GetCredentials: the twin offers the task site's user here), GetName = its user name;
 ' - DocumentWithMacro.GetTriggeredItem = the document's file (the item the action runs on);
-' - usynL.FieldEditorDialog (017's MacroBuilderDialog) under the panel's names, as the twin sets the same dialog:
+' - WizardViews.FieldEditorDialog (017's MacroBuilderDialog) under the panel's names, as the twin sets the same dialog:
 '   IsParentActivity = CanResultBeEmpty, AppendRadioButtonText = SetMacroHeaderTitle, AddContextMenuItemByFieldType =
 '   the brace style (MacroFieldParenthesis.Parenthesis = FlowerBraces, the twin's), GetMacroText = Result;
 ' - GridPaintSuspender.LockWindow = the painting lock; the panel's _configSettings, SetModifiedFlag (SetDirty), HelpPage.
@@ -67,7 +67,7 @@ Namespace ApplicationHost
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class FieldEditorDialog
         Public Sub IsParentActivity(ByVal value As Boolean)

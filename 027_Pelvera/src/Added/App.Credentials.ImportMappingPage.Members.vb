@@ -12,7 +12,7 @@
 ' - Dialogs.PreviewForm: the rows of a mapping template (its first table) in a grid.
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class BackgroundTask
 

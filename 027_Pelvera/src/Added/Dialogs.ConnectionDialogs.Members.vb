@@ -480,7 +480,7 @@ Namespace __n4048d5bc801d08858d6bc65e
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class BackgroundTask
         ''' <summary>The named process starts (FileBrowserForm's name for it).</summary>

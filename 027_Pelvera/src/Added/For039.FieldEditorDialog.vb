@@ -1,7 +1,7 @@
-' What 039's check-in options page (App/Export/Ui/CheckInOptionsPage) calls on the macro field editor (usynL.FieldEditorDialog,
+' What 039's check-in options page (App/Export/Ui/CheckInOptionsPage) calls on the macro field editor (WizardViews.FieldEditorDialog,
 ' 017's MacroBuilderDialog), under its names: custom macros allowed, the fields' header titles, the style the fields
 ' are written in, and the text built.
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class FieldEditorDialog
         Public Sub setAllowCustomMacrosValue(ByVal value As Boolean)

@@ -1,10 +1,10 @@
 ' What 039's reference dialogs (ReferenceSelection: ReferenceSettingsDialog, ReferenceSelectionForm) call on the one
-' BackgroundTask (usynL.BackgroundTask.vb): they start a named process and do its work in their BusyState /
+' BackgroundTask (WizardViews.BackgroundTask.vb): they start a named process and do its work in their BusyState /
 ' BusyStateChanged handlers, which run with the process's name while the status dialog shows (SetBusy raises the two
 ' with no name); the status dialog is the owner of the messages shown during the run.
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class BackgroundTask
 

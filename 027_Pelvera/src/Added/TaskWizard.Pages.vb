@@ -2,7 +2,7 @@
 ' SourcePage) call and that no file holds: written from their calls, on the built classes of this version.
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class BackgroundTask
 
@@ -448,7 +448,7 @@ Namespace ReportData
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class ProgressEventArgs
 

@@ -129,7 +129,7 @@ Public Class FileBrowserForm
     Private pendingInitialLoad As Boolean = True
     Private selectAllUpdating As Boolean = False
 
-    Private WithEvents taskRunner As usynL.BackgroundTask
+    Private WithEvents taskRunner As WizardViews.BackgroundTask
     Private shareDirectory As __ncc4788e0565f8959b622c539.DatabaseConnection
     Private dataService As SourceModels.WizardContext
 
@@ -1353,7 +1353,7 @@ Public Class FileBrowserForm
     ''' The task name passed to RunTask picks the work: Ф loads a local node, cze runs aol, czf
     ''' clears the grid, czg accepts and czi rejects the pending changes in the bound table.
     ''' </summary>
-    Private Sub TaskRunner_Completed(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs) Handles taskRunner.gIIbA
+    Private Sub TaskRunner_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles taskRunner.gIIbA
         Dim taskName As String = e.jpY74
 
         Select Case taskName
@@ -1381,7 +1381,7 @@ Public Class FileBrowserForm
     Private Sub RunTask(ByVal node As TreeNode, ByVal taskName As String)
         ' Each task gets a new runner. Assigning the WithEvents field moves the Handles
         ' taskRunner.gIIbA subscription to the new instance, so TaskRunner_Completed fires for it.
-        taskRunner = New usynL.BackgroundTask(True, CType(1, Pelvera.Windows.Application.UI.ProcessStartThreadUsage))
+        taskRunner = New WizardViews.BackgroundTask(True, CType(1, Pelvera.Windows.Application.UI.ProcessStartThreadUsage))
         Refresh()
         ' Refresh first, so the form repaints before the task starts.
         taskRunner.__n8ac99317c1eaf9a81127e756(Me, taskName, node)

@@ -10,7 +10,7 @@ Imports SourceModels
 Imports ConnectionTypes
 Imports LoggerProvider
 Imports ApplicationHost
-Imports usynL
+Imports WizardViews
 Imports __n9571a7e38acef1757c493517
 Namespace Dialogs
 ''' <summary>

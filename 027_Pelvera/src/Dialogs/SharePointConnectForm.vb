@@ -10,7 +10,7 @@ Namespace Dialogs
 ''' </summary>
 Public Class SharePointConnectForm
 
-    Private WithEvents SummaryTask As New usynL.BackgroundTask(False)
+    Private WithEvents SummaryTask As New WizardViews.BackgroundTask(False)
 
     Private resultPath As String
     Private currentWeb As Web

@@ -57,7 +57,7 @@ Public Class ShareSelectionForm
     Private progressTotal As Integer
     Private progressStep As Integer
     Private storedCredentials As System.Net.ICredentials
-    Private WithEvents ScanTask As usynL.BackgroundTask
+    Private WithEvents ScanTask As WizardViews.BackgroundTask
     Private localOnly As Boolean
     Private allSharePointDomain As Boolean
     ''' <summary>
@@ -127,7 +127,7 @@ Public Class ShareSelectionForm
     ''' The Case keys match the second argument callers give RunTask. nDYHUZ is cast to what those
     ''' callers pass first: a TreeNode for Ф, and a path-and-mode Object array for dne.
     ''' </summary>
-    Private Sub ScanTask_BackgroundTaskCompleted(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs) Handles ScanTask.BackgroundTaskCompleted
+    Private Sub ScanTask_BackgroundTaskCompleted(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles ScanTask.BackgroundTaskCompleted
         Select Case e.jpY74
             Case Strings2.Ф
                 Me.LoadNode(CType(e.nDYHUZ, TreeNode))
@@ -896,7 +896,7 @@ Public Class ShareSelectionForm
     ''' Me.ScanTask, so it relies on the field still being set during the call below.
     ''' </summary>
     Private Sub RunTask(ByVal defaultValue As Object, ByVal culture As String)
-        Me.ScanTask = New usynL.BackgroundTask(True, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.SingleThreadUsage)
+        Me.ScanTask = New WizardViews.BackgroundTask(True, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.SingleThreadUsage)
         Me.Refresh()
         Me.ScanTask.__n8ac99317c1eaf9a81127e756(Me, culture, defaultValue)
         Me.ScanTask = Nothing

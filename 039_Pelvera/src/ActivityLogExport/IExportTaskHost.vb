@@ -1,5 +1,5 @@
 Imports System.Net
-Imports usynL
+Imports WizardViews
 Imports Pelvera.XPlica.Exporting.Model
 
 Namespace ActivityLogExport

@@ -1,7 +1,7 @@
 Imports System.Collections.Generic
 Imports System.Linq
 Imports System.Windows.Forms
-Imports usynL
+Imports WizardViews
 Imports System.Data
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.Windows.Management

@@ -19,7 +19,7 @@ Partial Public Class MappingSettingsForm
     ''' e.nDYHUZ() holds depends on the case, so callers must pack the argument array to match the
     ''' key they send.
     ''' </summary>
-    Private Sub HandleActionRequest(ByVal sender As Object, ByVal e As usynL.StatusEventArgs)
+    Private Sub HandleActionRequest(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs)
         Select Case (e.jpY74())
             Case Strings2.hyz()
                 ' The report is built, shown and completed only when InitializeReport returns

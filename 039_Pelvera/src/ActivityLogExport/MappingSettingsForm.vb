@@ -57,7 +57,7 @@ Partial Public Class MappingSettingsForm : Inherits Windows.Forms.Form : Impleme
     Private inheritIndex = 11
     Private itemTypeIndex = 12
     Private defaultIndex = DefaultColumnIndex
-    Private processStatusUpdater As New usynL.ProgressReporter(True, ProcessStartThreadUsage.OnlyForEveryProcessThread)
+    Private processStatusUpdater As New WizardViews.ProgressReporter(True, ProcessStartThreadUsage.OnlyForEveryProcessThread)
 
     Public Sub New(ByVal e As Boolean)
         InitializeComponent()

@@ -1,10 +1,10 @@
 ' The migrator UI's progress reporter and the activity-log contracts that no file holds (written from their callers in
-' 039's MetadataViewer, ActivityLogExport and ActivityLogReports folders). ProgressReporter is usynL's
+' 039's MetadataViewer, ActivityLogExport and ActivityLogReports folders). ProgressReporter is WizardViews's
 ' StatusDialogController (017) under the name these screens use: a run opens the status dialog and raises the screen's
 ' event on the worker, with the command key and argument the screen passed.
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
     Public Class StatusEventArgs
         Inherits ProcessingEventArgs

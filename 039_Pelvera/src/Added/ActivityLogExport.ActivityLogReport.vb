@@ -137,7 +137,7 @@ Namespace ActivityLogExport
         End Property
 
         ''' <summary>The host's progress reporter, as the file writers call it.</summary>
-        Private ReadOnly Property Progress() As usynL.ProgressReporter
+        Private ReadOnly Property Progress() As WizardViews.ProgressReporter
             Get
                 Return ProgressReporter
             End Get
@@ -751,7 +751,7 @@ Namespace RemotingHelpers
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The status dialog's calls under the names the report pages use.</summary>
     Partial Public Class ProgressReporter

@@ -188,7 +188,7 @@ Namespace ActivityLogExport
         End Property
 
         ''' <summary>The host's progress reporter (the status dialog the file writers report to).</summary>
-        Public ReadOnly Property StatusDisplay() As usynL.ProgressReporter
+        Public ReadOnly Property StatusDisplay() As WizardViews.ProgressReporter
             Get
                 Return ProgressReporter
             End Get
@@ -759,7 +759,7 @@ Namespace AppHost
     Partial Public Class ExportTaskBase
 
         ''' <summary>The host's progress reporter (set by SetUpdator), through which the pages report while they fill.</summary>
-        Public ReadOnly Property ProgressReporter() As usynL.ProgressReporter
+        Public ReadOnly Property ProgressReporter() As WizardViews.ProgressReporter
             Get
                 Return m_progressReporter
             End Get
@@ -823,7 +823,7 @@ Namespace RemotingHelpers
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The status dialog's calls under the names the log tables use.</summary>
     Partial Public Class ProgressReporter

@@ -1,7 +1,7 @@
 ' The navigator base's site fields under the names App\ExportTasks\Ca5pW.vb's navigators (WebCopyTaskView,
 ' BulkWebTaskView) read and set them by, declared in no file: the sites the connection pages hand to the navigator
 ' (ExportViewBase's SourceLocation/DestinationLocation, which ExportTaskView's SourceWeb/DestinationWeb use).
-Namespace usynL
+Namespace WizardViews
 
 Partial Public Class ExportViewBase
 

@@ -8,7 +8,7 @@
 '    name ServiceDiscovery.ProfileCommonManager.CheckXPlicaServices; its host name is where the migrator agent listens.
 Imports Pelvera.SharePoint.Remoting
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class ProgressReporter
         Public Event PrepareToCheckStatus(ByVal sender As Object, ByVal e As StatusEventArgs)

@@ -2,7 +2,7 @@
 ' pages: the stored credential profiles are part 016's ProfileManagerBase (as AppHost.CredentialStore), user names
 ' are split as the profile store splits them, the program's folders are the folder of the program, the sheets of a
 ' metadata file are read as part 035's FileInfoFetcher reads them, and the owner/update handle that a page sets on
-' entering its Load and clears on leaving it is the window update lock (usynL.NativeMethods.LockWindowUpdate).
+' entering its Load and clears on leaving it is the window update lock (WizardViews.NativeMethods.LockWindowUpdate).
 Imports System.Net
 Imports Pelvera.DMS
 
@@ -64,7 +64,7 @@ Namespace ControlHost
         End Sub
 
         Public Shared Function LockWindowUpdate(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class
@@ -75,7 +75,7 @@ Namespace ControlHost
         End Sub
 
         Public Shared Function SetHandle(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class
@@ -86,7 +86,7 @@ Namespace ControlHost
         End Sub
 
         Public Shared Function SetOwner(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class
@@ -97,7 +97,7 @@ Namespace ControlHost
         End Sub
 
         Public Shared Function SetOwnerHandle(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class
@@ -108,7 +108,7 @@ Namespace ControlHost
         End Sub
 
         Public Shared Function SetForegroundWindow(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class
@@ -119,7 +119,7 @@ Namespace ControlHost
         End Sub
 
         Public Shared Function SetWindowText(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class
@@ -130,7 +130,7 @@ Namespace ControlHost
         End Sub
 
         Public Shared Function bFim7Z(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class

@@ -145,7 +145,7 @@ Namespace Contracts
         End Sub
 
         Public Shared Function TrustCurrentApplication(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class
@@ -166,7 +166,7 @@ Namespace Contracts
     Partial Public NotInheritable Class ComInterop
 
         Public Shared Function SetOwnerWindow(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class

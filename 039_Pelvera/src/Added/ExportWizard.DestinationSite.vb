@@ -82,7 +82,7 @@ Partial Public Module SiteConnectionValues
 
     ''' <summary>Connects to the site (its SPWeb); the page's reporter shows the run, the request has no updater.</summary>
     <Extension()>
-    Public Function OpenSite(ByVal request As CollectionModel.NodeFilter, ByVal url As String, ByRef errorMessage As String, ByVal reporter As usynL.ProgressReporter) As SPWeb
+    Public Function OpenSite(ByVal request As CollectionModel.NodeFilter, ByVal url As String, ByRef errorMessage As String, ByVal reporter As WizardViews.ProgressReporter) As SPWeb
         Return request.Connect(url)
     End Function
 

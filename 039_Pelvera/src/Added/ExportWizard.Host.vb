@@ -1,11 +1,11 @@
 ' The contracts between the publish wizard's navigators (App\ExportTasks) and the ExportWizard pages that no file holds,
-' written from those pages: the host's connected sites (usynL.IViewHost, which ActivityLogExport.IExportTaskHost
+' written from those pages: the host's connected sites (WizardViews.IViewHost, which ActivityLogExport.IExportTaskHost
 ' inherits), the page interfaces the pages implement their button flags by (017's IWizardViewTransition under the
-' pages' names), and the progress reporter's events and calls under the names these pages use (a run of usynL's
+' pages' names), and the progress reporter's events and calls under the names these pages use (a run of WizardViews's
 ' StatusDialogController: the page's handler runs on the worker while the status dialog shows).
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The sites the wizard's connection pages open and hand to the host for the later pages.</summary>
     Public Interface IViewHost

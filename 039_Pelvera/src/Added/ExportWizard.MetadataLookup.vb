@@ -38,7 +38,7 @@ Namespace AppHost
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class ProgressReporter
 

@@ -5,14 +5,14 @@
 ' DestinationSitePage hand their sites to a ReferenceSelection.ExportWizardContext, which these navigators are not: they
 ' are IExportTaskHost; Csh83Z is the batch file step, whose twin Wizards\Views\BatchFileView is a FormView read through
 ' ITaskContext). The navigators ask only the constructor of
-' them (ViewName, SetDirty and the button flags come from usynL.WizardPageBase); their controls are in no file.
+' them (ViewName, SetDirty and the button flags come from WizardViews.WizardPageBase); their controls are in no file.
 Imports Pelvera.XPlica.Exporting.Model
 
 Namespace ExportWizard
 
     ''' <summary>The first page of the three navigators (ExportTaskView's key MigrateDestinationSelectForm).</summary>
     Public Class ExportViewDh
-        Inherits usynL.WizardPageBase
+        Inherits WizardViews.WizardPageBase
 
         Private ReadOnly m_taskSettings As TaskSettings
 
@@ -25,7 +25,7 @@ Namespace ExportWizard
 
     ''' <summary>ExportTaskView's page under the key MigrateXPlicaSearchSettings (reset when the version or lookup page changes).</summary>
     Public Class ExportViewBmpzuz
-        Inherits usynL.WizardPageBase
+        Inherits WizardViews.WizardPageBase
 
         Private ReadOnly m_taskSettings As TaskSettings
 
@@ -38,7 +38,7 @@ Namespace ExportWizard
 
     ''' <summary>The second page of the web copy and bulk navigators (Ca5pW.vb).</summary>
     Public Class Hrmy4Z
-        Inherits usynL.WizardPageBase
+        Inherits WizardViews.WizardPageBase
 
         Private ReadOnly m_taskSettings As TaskSettings
 
@@ -51,7 +51,7 @@ Namespace ExportWizard
 
     ''' <summary>The third page of the web copy and bulk navigators (Ca5pW.vb).</summary>
     Public Class Csh83Z
-        Inherits usynL.WizardPageBase
+        Inherits WizardViews.WizardPageBase
 
         Private ReadOnly m_taskSettings As TaskSettings
 

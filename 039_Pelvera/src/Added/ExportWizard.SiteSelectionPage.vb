@@ -4,7 +4,7 @@
 Imports System.Runtime.CompilerServices
 Imports Pelvera.XPlica.Exporting.Model
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class ProgressReporter
 

@@ -92,7 +92,7 @@ Namespace CollectionModel
     Partial Public Class NodeFilter
 
         ''' <summary>Connects to the site (its SPWeb); the page's reporter shows the run, the request has no updater.</summary>
-        Public Function GetSite(ByVal url As String, ByVal fileUrl As String, ByVal reporter As usynL.ProgressReporter) As SPWeb
+        Public Function GetSite(ByVal url As String, ByVal fileUrl As String, ByVal reporter As WizardViews.ProgressReporter) As SPWeb
             Return Connect(url, fileUrl)
         End Function
 

@@ -1,7 +1,7 @@
 ' What the publish wizard's run page (ExportWizard.TaskRunView: runs the task in-process, then "View Task Log" opens
 ' MetadataViewer.TaskActivityForm) calls and no file holds, written from the page and its designer:
 '  - its designer's components container; FormCurrentView, the page's view name (017's FormView.ViewName, the key the
-'    navigator addresses the page by); ViewHelp, its help topic (usynL.WizardPageBase.HelpString);
+'    navigator addresses the page by); ViewHelp, its help topic (WizardViews.WizardPageBase.HelpString);
 '  - ExportWizard.ViewResources.RunTaskView: the run page's view name (a string table no file holds; placeholder, its
 '    own name).
 '  - the run's values as an AppHost.IActivityLogNode (the page implements it; the values it hands the log entry).

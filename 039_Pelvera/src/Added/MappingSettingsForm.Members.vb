@@ -382,7 +382,7 @@ Namespace __n9571a7e38acef1757c493517
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class StatusEventArgs
 

@@ -3,7 +3,7 @@
 ' use (part 035's template folders), declared nowhere in the first commit.
 Imports Pelvera.XPlica
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class StatusEventArgs
 
@@ -106,7 +106,7 @@ Namespace ExportWizard
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The macro builder under the name the item options page and the column mapping editor
     ''' (ActivityLogExport.MappingEditorForm) open it by: 017's MacroBuilderDialog (which can't be inherited; the same
@@ -249,7 +249,7 @@ Public Module WizardPageStringResources
     Private ReadOnly strings As New WizardPageStrings()
 
     <System.Runtime.CompilerServices.Extension()>
-    Public Function StringResources(ByVal page As usynL.WizardPageBase) As WizardPageStrings
+    Public Function StringResources(ByVal page As WizardViews.WizardPageBase) As WizardPageStrings
         Return strings
     End Function
 

@@ -2,7 +2,7 @@
 ' SharePointConnection/MetadataForm in another version (the same paged grid over a data file reader), so each name is
 ' the member that form calls at the same place: the progress reporter's run, busy bar, status with percentage, cancel
 ' button and status window, the run's key, and the grid's painting lock and column fit.
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class ProgressReporter
 

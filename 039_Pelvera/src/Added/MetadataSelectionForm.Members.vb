@@ -4,7 +4,7 @@ Imports System.Globalization
 Imports System.Windows.Forms
 Imports DocumentTools
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class StatusEventArgs
 

@@ -683,7 +683,7 @@ Namespace MetadataViewer
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class ProgressReporter
 

@@ -12,7 +12,7 @@
 '  - AccountSettingsStore.ApplicationStartUpPath: the program's folder, where the save dialog starts;
 '  - the progress reporter's calls: SetCurrentView runs the page's step on the status dialog (the form's StatusChanged
 '    handler gets the flag and the page back), SetPageUpdatingFlag, and the cancel request's answer (SetStatus).
-Imports usynL
+Imports WizardViews
 
 Namespace MetadataViewer
 
@@ -152,7 +152,7 @@ Namespace AppHost
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class ProgressReporter
 

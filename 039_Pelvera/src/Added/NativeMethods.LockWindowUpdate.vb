@@ -1,6 +1,6 @@
-' The window update lock under the name the profile manager and the add profile dialog call (usynL.NativeMethods): 039's
+' The window update lock under the name the profile manager and the add profile dialog call (WizardViews.NativeMethods): 039's
 ' Pelvera.Windows.Application.UI.Native.GridView lock, which is not taken where user32 is missing.
-Namespace usynL
+Namespace WizardViews
 
     Public NotInheritable Class NativeMethods
 

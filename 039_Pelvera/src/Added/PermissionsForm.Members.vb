@@ -108,7 +108,7 @@ Namespace ActivityLogReports
         Private m_objColumnStore As ColumnStoreManager
         Private ReadOnly MappingData As New AppHost.DataSourceHelper()
         Private ReadOnly mappingReferences As New TemplateReferences()
-        Private processStatusUpdater As New usynL.ProgressReporter(True, ProcessStartThreadUsage.OnlyForEveryProcessThread)
+        Private processStatusUpdater As New WizardViews.ProgressReporter(True, ProcessStartThreadUsage.OnlyForEveryProcessThread)
 
         ' The grids' tables: domains, users, permissions (source, destination; keyed where their callers find rows: the
         ' domain and permission on the destination, the user on the source), the column rows, custom fields, created
@@ -389,7 +389,7 @@ Namespace AppHost
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ' The template mappings window's calls of its progress reporter: a keyed request posted (the reporter's Run), the
     ' status text and percentage, the busy marquee and the progress display.

@@ -2,7 +2,7 @@
 ' reporter and grid helper and that no file holds (written from those screens): the status dialog's Cancel click (part
 ' 017's StatusDialogController.CancelClicked) under the event names and arguments each screen handles, its worker event,
 ' and the dialog's settings under the screens' names.
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The cancel click of the status dialog (MetadataViewForm).</summary>
     Public Class CancelStatusEventArgs

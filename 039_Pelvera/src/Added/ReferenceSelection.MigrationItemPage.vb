@@ -4,7 +4,7 @@
 ' - the tooltip its designer sets (a page base member of its version, as 027's and 015's pages declare it);
 ' - DisplayMessage (a warning about a control, which then takes the focus) and the message box title
 '   (GlobalInstances: the product name of the application's error log writer);
-' - the macro field editor under its WizardFramework name: 027's usynL.FieldEditorDialog (017's MacroBuilderDialog),
+' - the macro field editor under its WizardFramework name: 027's WizardViews.FieldEditorDialog (017's MacroBuilderDialog),
 '   the preset fields being its macros and their header titles;
 ' - the check of its folder name template: the task manager's file name check (ControlHost.CredentialParser);
 ' - the task's library name for the editor's preview: the last segment of the source address (empty for a site's
@@ -76,7 +76,7 @@ End Namespace
 Namespace WizardFramework
 
     Public Class FieldEditorDialog
-        Inherits usynL.FieldEditorDialog
+        Inherits WizardViews.FieldEditorDialog
 
         Public Sub New(ByVal title As String, ByVal text As String, ByVal fields As Dictionary(Of String, String))
             MyBase.New(title, text, fields)

@@ -40,7 +40,7 @@ Namespace CollectionModel
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class ProgressReporter
 

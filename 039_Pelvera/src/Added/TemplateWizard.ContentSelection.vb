@@ -31,7 +31,7 @@ Namespace Contracts
     Partial Public NotInheritable Class ComInterop
 
         Public Shared Function SetOwnerHandle(ByVal handle As IntPtr) As Boolean
-            Return usynL.NativeMethods.LockWindowUpdate(handle)
+            Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 
     End Class
@@ -63,7 +63,7 @@ Namespace ActivityLogReports
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class StatusEventArgs
 

@@ -32,7 +32,7 @@ End Namespace
 
 ' The process name the export template wizard's template page (ExportTemplateWizard TemplateSettingsPage) reads from
 ' its status updater's event: the key the run was started with.
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class StatusEventArgs
 

@@ -2,7 +2,7 @@
 ' ExportTemplateWizard, ReferenceSelection) implement and call, written from those pages: each page interface
 ' is part 017's button flags (IWizardViewTransition) under the name a page implements them by, and the
 ' page's lifecycle where the page implements it through the interface. The pages' BackgroundTask and
-' ProgressEventArgs are part 027's usynL ones (027 Added/usynL.BackgroundTask*.vb).
+' ProgressEventArgs are part 027's WizardViews ones (027 Added/WizardViews.BackgroundTask*.vb).
 Imports Pelvera.Windows.Application.UI
 
 Namespace WizardFramework
@@ -36,7 +36,7 @@ Namespace WizardFramework
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The button flags under the name the export template wizard's destination site page implements them by.</summary>
     Public Interface IConnectionPage
@@ -45,7 +45,7 @@ Namespace usynL
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>The button flags under the name the export template wizard's template settings page implements them by, with its check.</summary>
     Public Interface IWizardViewBase

@@ -4,8 +4,8 @@ Imports Pelvera.SharePoint.Remoting.Common.Types
 
 Namespace ExportTemplateWizard
 Partial Public Class ContentSelectionPage
-    Inherits usynL.WizardPageBase
-    Implements usynL.IWizardPage
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IWizardPage
 
     Private currentTask As Pelvera.XPlica.Exporting.Model.TaskSettings
     Private sourceWeb As WebInfo
@@ -30,7 +30,7 @@ Partial Public Class ContentSelectionPage
 
 #Region "Properties"
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
@@ -39,19 +39,19 @@ Partial Public Class ContentSelectionPage
     ''' <summary>
     ''' Finish is offered only on the last page, where no next view is named.
     ''' </summary>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             Return (Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             Return Not (Navigator.PreviousViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Not (Navigator.NextViewName = String.Empty)
         End Get
@@ -60,7 +60,7 @@ Partial Public Class ContentSelectionPage
     ''' <summary>
     ''' Going back skips Validate, so an empty mapping does not block it.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             Return False
         End Get
@@ -202,9 +202,9 @@ Partial Public Class ContentSelectionPage
 
 #Region "Processing"
 
-    Private WithEvents processStatusUpdater As New usynL.IStatusUpdater(False)
+    Private WithEvents processStatusUpdater As New WizardViews.IStatusUpdater(False)
 
-    Private Sub ProcessJob(ByVal sender As Object, ByVal args As usynL.StatusEventArgs) Handles processStatusUpdater.StatusUpdated
+    Private Sub ProcessJob(ByVal sender As Object, ByVal args As WizardViews.StatusEventArgs) Handles processStatusUpdater.StatusUpdated
         Try
             Me.processStatusUpdater.SetBusy(True)
             Select Case args.GetMessage()
@@ -229,7 +229,7 @@ Partial Public Class ContentSelectionPage
     End Sub
 
     Private Sub StartJob(ByVal node As TreeNode, ByVal statusText As String)
-        Me.processStatusUpdater = New usynL.IStatusUpdater(False)
+        Me.processStatusUpdater = New WizardViews.IStatusUpdater(False)
         Me.Refresh()
         Me.processStatusUpdater.SetEvent(Me, statusText, node)
         Me.processStatusUpdater = Nothing

@@ -1,7 +1,7 @@
 Namespace ExportTemplateWizard
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Class CredentialManagerStepV2
-        Inherits usynL.WizardPageBase
+        Inherits WizardViews.WizardPageBase
 
         'Form overrides dispose to clean up the component list.
         <System.Diagnostics.DebuggerNonUserCode()> _

@@ -9,8 +9,8 @@ Namespace ExportTemplateWizard
     ''' passwords go to the credential store.
     ''' </summary>
     Friend Class CredentialManagerStepV2
-        Inherits usynL.WizardPageBase
-        Implements usynL.IWizardView
+        Inherits WizardViews.WizardPageBase
+        Implements WizardViews.IWizardView
 
         Friend Sub New(ByVal fwkctx As String, ByVal taskstngs As Pelvera.XPlica.Exporting.Model.TaskSettings)
             MyBase.New(fwkctx)
@@ -37,21 +37,21 @@ Namespace ExportTemplateWizard
 #Region " Overriden members"
 
         ' Specifies if this view should support "Back" action.
-        Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardView.SupportsBack
+        Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardView.SupportsBack
             Get
                 Return Navigator.PreviousViewName <> String.Empty
             End Get
         End Property
 
         'Specifies if this view should support "Cancel" action.
-        Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardView.SupportsCancel
+        Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardView.SupportsCancel
             Get
                 Return True
             End Get
         End Property
 
         'Specifies if this view should support "Finish" action.
-        Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardView.SupportsFinish
+        Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardView.SupportsFinish
             Get
                 'Finish should be enabled after this view, if there are no views
                 'following this view.
@@ -60,7 +60,7 @@ Namespace ExportTemplateWizard
         End Property
 
         'Specifies if this view should support "Next" action.
-        Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardView.SupportsNext
+        Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardView.SupportsNext
             Get
                 Return Navigator.NextViewName <> String.Empty
             End Get
@@ -68,7 +68,7 @@ Namespace ExportTemplateWizard
 
         'Specifies if "SaveChanges" method must be called when the "Back" button is
         'clicked.
-        Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardView.ValidateOnBack
+        Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardView.ValidateOnBack
             Get
                 Return False
             End Get

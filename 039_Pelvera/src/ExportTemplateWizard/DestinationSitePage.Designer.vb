@@ -2,8 +2,8 @@ Imports System.ComponentModel
 Namespace ExportTemplateWizard
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class DestinationSitePage
-    Inherits usynL.WizardPageBase
-    Implements usynL.IConnectionPage
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IConnectionPage
 
     'Form overrides dispose to clean up the component list.
     <DebuggerNonUserCode()> _

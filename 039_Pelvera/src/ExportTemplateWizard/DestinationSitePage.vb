@@ -50,7 +50,7 @@ Public Class DestinationSitePage
     End Property
 #End Region
 
-    Private WithEvents processStatusUpdater As New usynL.IStatusUpdater(False)
+    Private WithEvents processStatusUpdater As New WizardViews.IStatusUpdater(False)
     Private taskSettings As TaskSettings
     Private m_provider As StsProvider = StsProvider.Adfs2007
     Private m_password As String
@@ -393,7 +393,7 @@ Public Class DestinationSitePage
         Me.IsDirty = True
     End Sub
 
-    Private Sub processStatusUpdater_ProgressStart(ByVal sender As Object, ByVal args As usynL.StatusEventArgs) Handles processStatusUpdater.ProgressStart
+    Private Sub processStatusUpdater_ProgressStart(ByVal sender As Object, ByVal args As WizardViews.StatusEventArgs) Handles processStatusUpdater.ProgressStart
         Me.processStatusUpdater.SetBusy(True)
 
         Try

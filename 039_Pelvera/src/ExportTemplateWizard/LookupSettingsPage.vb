@@ -3,7 +3,7 @@ Imports System.Reflection
 
 Namespace ExportTemplateWizard
 Partial Public Class LookupSettingsPage
-    Implements usynL.IWizardView
+    Implements WizardViews.IWizardView
 #Region " Windows Form Designer generated code "
 
     Public Sub New(ByVal viewName As String, ByVal taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings)
@@ -23,32 +23,32 @@ Partial Public Class LookupSettingsPage
 
 #Region "Public Method"
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardView.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardView.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardView.SupportsFinish
         Get
             ' Finish is offered only on the last page, the one with no next view.
             Return (Me.Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardView.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardView.SupportsBack
         Get
             Return Not (Me.Navigator.PreviousViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardView.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardView.SupportsNext
         Get
             Return Not (Me.Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardView.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardView.ValidateOnBack
         Get
             Return False
         End Get
@@ -510,7 +510,7 @@ Partial Public Class LookupSettingsPage
     End Sub
 
 
-    Private WithEvents processStatusUpdater As New usynL.IStatusUpdater(False)
+    Private WithEvents processStatusUpdater As New WizardViews.IStatusUpdater(False)
     Private contentLoaded As Boolean = False
     Private recordCount As Long = 0
 
@@ -518,7 +518,7 @@ Partial Public Class LookupSettingsPage
     ''' contentLoaded is reset before the load so that an exception leaves it False. Lock(False)
     ''' sits in Finally so the updater is unlocked even when the load throws.
     ''' </summary>
-    Private Sub processStatusUpdater_Execute(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.Execute
+    Private Sub processStatusUpdater_Execute(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.Execute
         contentLoaded = False
         Try
             processStatusUpdater.ChangeStatusMessage(ReportStrings.LoadingContentStatus)

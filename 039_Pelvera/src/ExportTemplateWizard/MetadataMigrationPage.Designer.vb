@@ -4,7 +4,7 @@ Imports System.Diagnostics
 Namespace ExportTemplateWizard
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MetadataMigrationPage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -4,7 +4,7 @@ Imports System.Web.Services.Protocols
 Imports Pelvera.XPlica.Exporting.Model
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
-Imports usynL
+Imports WizardViews
 Imports Contracts
 Imports Logging
 Imports ActivityLogReports

@@ -1,7 +1,7 @@
 Namespace ExportTemplateWizard
 Friend Class TemplateSettingsPage
-    Inherits usynL.WizardPageBase
-    Implements usynL.IWizardViewBase
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IWizardViewBase
 
     ''' <summary>
     ''' This is the settings object passed in by the caller. Save writes the chosen names straight
@@ -19,13 +19,13 @@ Friend Class TemplateSettingsPage
 
 #Region "IWizardViewBase implementation"
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardViewBase.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardViewBase.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardViewBase.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardViewBase.SupportsFinish
         Get
             ' Finish is offered only on the last page, where the navigator has no next view.
             Return (Navigator.NextViewName = String.Empty)
@@ -33,13 +33,13 @@ Friend Class TemplateSettingsPage
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardViewBase.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardViewBase.SupportsBack
         Get
             Return (Navigator.PreviousViewName <> String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardViewBase.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardViewBase.SupportsNext
         Get
             Return (Navigator.NextViewName <> String.Empty)
 
@@ -49,7 +49,7 @@ Friend Class TemplateSettingsPage
     ''' <summary>
     ''' Going back never runs Validate.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardViewBase.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardViewBase.ValidateOnBack
         Get
             Return False
         End Get
@@ -148,7 +148,7 @@ Friend Class TemplateSettingsPage
     ''' Always passes, because every list is a DropDownList and Load and the reloads always leave
     ''' something selected.
     ''' </summary>
-    Public Overloads Overrides Function Validate() As Boolean Implements usynL.IWizardViewBase.Validate
+    Public Overloads Overrides Function Validate() As Boolean Implements WizardViews.IWizardViewBase.Validate
         Return True
     End Function
 
@@ -207,13 +207,13 @@ Friend Class TemplateSettingsPage
 
 #Region "Events"
 
-    Private WithEvents processStatusUpdater As New usynL.IStatusUpdater(False)
+    Private WithEvents processStatusUpdater As New WizardViews.IStatusUpdater(False)
 
     ''' <summary>
     ''' Both process names are handled here. Each shows a status image for the duration and turns it
     ''' off in Finally.
     ''' </summary>
-    Private Sub processStatusUpdater_LoadProcess(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.LoadProcess
+    Private Sub processStatusUpdater_LoadProcess(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.LoadProcess
         ' Raised on the status dialog's worker: the lists are filled on the page's thread.
         If Me.InvokeRequired Then
             Me.Invoke(New MethodInvoker(Sub() processStatusUpdater_LoadProcess(sender, e)))

@@ -1,7 +1,7 @@
 Namespace ExportWizard
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Class AuthenticationSchedulePage
-        Inherits usynL.WizardPageBase
+        Inherits WizardViews.WizardPageBase
 
         'UserControl overrides dispose to clean up the component list.
         <System.Diagnostics.DebuggerNonUserCode()> _

@@ -1,6 +1,6 @@
 Namespace ExportWizard
     Partial Friend Class BulkImportPage
-        Implements usynL.IWizardPage
+        Implements WizardViews.IWizardPage
 
         Private mTask As Pelvera.XPlica.Exporting.Model.TaskSettings
         Private mBulkImportOverwrite As Pelvera.XPlica.Exporting.Model.BulkImportOverwrite
@@ -14,32 +14,32 @@ Namespace ExportWizard
             InitializeComponent()
         End Sub
 
-        Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+        Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
             Get
                 Return True
             End Get
         End Property
 
-        Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+        Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
             Get
                 ' Finish is offered only on the last page, where no next view is named.
                 Return Navigator.NextViewName = String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+        Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
             Get
                 Return Navigator.PreviousViewName <> String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+        Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
             Get
                 Return Navigator.NextViewName <> String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+        Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
             Get
                 Return False
             End Get

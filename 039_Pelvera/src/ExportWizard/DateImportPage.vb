@@ -4,7 +4,7 @@ Namespace ExportWizard
 ''' current date or a metadata column is used. The choice is written into the task lookup.
 ''' </summary>
 Friend Class DateImportPage
-    Implements usynL.IWizardPage
+    Implements WizardViews.IWizardPage
 
     Private lookupSettings As TaskLookup
 
@@ -28,40 +28,40 @@ Friend Class DateImportPage
 
     End Sub
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only when there is no next view.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             ' Back is offered only when a previous view exists.
             Return Not Navigator.PreviousViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Not Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             ' Going back does not run Validate, so an incomplete column choice does not block it.
             Return False
         End Get
     End Property
 
-    Public Overrides Sub Load() Implements usynL.IWizardPage.Load
+    Public Overrides Sub Load() Implements WizardViews.IWizardPage.Load
 
         Try
 
@@ -204,7 +204,7 @@ Friend Class DateImportPage
 
     End Sub
 
-    Public Overrides Function Validate() As Boolean Implements usynL.IWizardPage.Validate
+    Public Overrides Function Validate() As Boolean Implements WizardViews.IWizardPage.Validate
 
         Try
             ' Rows in a disabled group panel are not validated.
@@ -275,7 +275,7 @@ Friend Class DateImportPage
 
     End Function
 
-    Public Overrides Sub Save() Implements usynL.IWizardPage.Save
+    Public Overrides Sub Save() Implements WizardViews.IWizardPage.Save
         'Bind the system define settings to the table
 
         Try

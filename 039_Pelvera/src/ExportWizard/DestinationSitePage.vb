@@ -4,13 +4,13 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 
 Namespace ExportWizard
 Partial Public Class DestinationSitePage
-    Implements usynL.IWizardPage, IResettable
+    Implements WizardViews.IWizardPage, IResettable
 
     Private m_taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
     Private dest As SiteConnection
     Private _temp As String
     Private m_provider As StsProvider = StsProvider.None
-    Private WithEvents processStatusUpdater As New usynL.ProgressReporter(True)
+    Private WithEvents processStatusUpdater As New WizardViews.ProgressReporter(True)
     Private m_SiteTemplates As New List(Of String)
     Private isDestinationExists As Boolean = False
     Private IsLoadingControls As Boolean = False
@@ -33,32 +33,32 @@ Partial Public Class DestinationSitePage
 
     End Sub
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only on the last page, where no next view exists.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             Return Not (Navigator.PreviousViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Not (Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             Return False
         End Get
@@ -412,7 +412,7 @@ Partial Public Class DestinationSitePage
         End If
     End Sub
 
-    Private Sub processStatusUpdater_CancelRequested(ByVal sender As Object, ByVal e As usynL.ProcessCancelEventArgs) Handles processStatusUpdater.CancelRequested
+    Private Sub processStatusUpdater_CancelRequested(ByVal sender As Object, ByVal e As WizardViews.ProcessCancelEventArgs) Handles processStatusUpdater.CancelRequested
     End Sub
 
     ''' <summary>
@@ -420,7 +420,7 @@ Partial Public Class DestinationSitePage
     ''' _devicePermissionError and hasXPlicaServices, which Validate reads after Start returns. All
     ''' of them are reset first, so nothing from an earlier run carries over.
     ''' </summary>
-    Private Sub processStatusUpdater_ProcessStatusChanged(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.ProcessStatusChanged
+    Private Sub processStatusUpdater_ProcessStatusChanged(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.ProcessStatusChanged
         processStatusUpdater.SetInProgress(True)
         processStatusUpdater.SetCancelEnabled(True)
         Try

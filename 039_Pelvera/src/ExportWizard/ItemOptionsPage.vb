@@ -5,8 +5,8 @@ Imports System.Collections.Generic
 
 Namespace ExportWizard
 Partial Friend Class ItemOptionsPage
-    Inherits usynL.WizardPageBase
-    Implements usynL.IWizardPage
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IWizardPage
 
     Friend Sub New(ByVal viewName As String, ByVal settings As Pelvera.XPlica.Exporting.Model.TaskSettings)
 
@@ -27,32 +27,32 @@ Partial Friend Class ItemOptionsPage
     End Sub
 
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only on the last page, where the navigator has no next view.
             Return (CType(Me.Navigator.NextViewName, String) = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             Return Not (CType(Me.Navigator.PreviousViewName, String) = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Not (CType(Me.Navigator.NextViewName, String) = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             ' Going back skips Validate, so an invalid alternate file name never blocks leaving
             ' the page backwards.
@@ -310,7 +310,7 @@ Partial Friend Class ItemOptionsPage
     Private Sub InsertFieldButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles InsertFieldButton.Click
 
         Dim macroValues As Dictionary(Of String, String)
-        Dim macroBuilder As usynL.MacroBuilderForm = Nothing
+        Dim macroBuilder As WizardViews.MacroBuilderForm = Nothing
 
         Try
 
@@ -325,7 +325,7 @@ Partial Friend Class ItemOptionsPage
             ' A sample counter value, used only for the preview.
             macroValues.Add(Strings2.GetCounterMacroKey(), CStr(1))
 
-            macroBuilder = New usynL.MacroBuilderForm("Alternate file name", Me.AlternateFileNameTextBox.Text.Trim(), macroValues)
+            macroBuilder = New WizardViews.MacroBuilderForm("Alternate file name", Me.AlternateFileNameTextBox.Text.Trim(), macroValues)
             macroBuilder.EnableFieldList(True)
             macroBuilder.Text = "Alternate file name field"
             ' These are the same "%(" and ")" delimiters that IsValidAlternateFileName strips.
@@ -351,8 +351,8 @@ Partial Friend Class ItemOptionsPage
     End Sub
 
 
-    Private WithEvents processStatusUpdater As usynL.ProgressReporter = New usynL.ProgressReporter(True, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.UsingThread)
-    Private Sub ProcessStatusUpdated(ByVal sender As Object, ByVal statusArgs As usynL.StatusEventArgs) Handles processStatusUpdater.OnUpdateProgress
+    Private WithEvents processStatusUpdater As WizardViews.ProgressReporter = New WizardViews.ProgressReporter(True, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.UsingThread)
+    Private Sub ProcessStatusUpdated(ByVal sender As Object, ByVal statusArgs As WizardViews.StatusEventArgs) Handles processStatusUpdater.OnUpdateProgress
         Dim processStatusExecute As String = statusArgs.GetProcessName()
         Select Case processStatusExecute
             Case "GetSharePointData"

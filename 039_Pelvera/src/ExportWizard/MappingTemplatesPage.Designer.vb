@@ -3,7 +3,7 @@ Imports Pelvera.XPlica.Exporting.Model
 Namespace ExportWizard
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MappingTemplatesPage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -15,7 +15,7 @@ Namespace ExportWizard
 ''' TaskSettings.
 ''' </summary>
 Public Class MappingTemplatesPage
-    Implements usynL.INavigableView
+    Implements WizardViews.INavigableView
 
     Private _taskSettings As TaskSettings
 
@@ -26,7 +26,7 @@ Public Class MappingTemplatesPage
         InitializeComponent()
     End Sub
 
-    Public ReadOnly Property SupportsCancel As Boolean Implements usynL.INavigableView.SupportsCancel
+    Public ReadOnly Property SupportsCancel As Boolean Implements WizardViews.INavigableView.SupportsCancel
         Get
             Return True
         End Get
@@ -35,19 +35,19 @@ Public Class MappingTemplatesPage
     ''' <summary>
     ''' Finish is offered only when there is no next page.
     ''' </summary>
-    Public ReadOnly Property SupportsFinish As Boolean Implements usynL.INavigableView.SupportsFinish
+    Public ReadOnly Property SupportsFinish As Boolean Implements WizardViews.INavigableView.SupportsFinish
         Get
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack As Boolean Implements usynL.INavigableView.SupportsBack
+    Public ReadOnly Property SupportsBack As Boolean Implements WizardViews.INavigableView.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext As Boolean Implements usynL.INavigableView.SupportsNext
+    Public ReadOnly Property SupportsNext As Boolean Implements WizardViews.INavigableView.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
@@ -56,7 +56,7 @@ Public Class MappingTemplatesPage
     ''' <summary>
     ''' Going back leaves the page without running Validate.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack As Boolean Implements usynL.INavigableView.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack As Boolean Implements WizardViews.INavigableView.ValidateOnBack
         Get
             Return False
         End Get
@@ -250,14 +250,14 @@ Public Class MappingTemplatesPage
         End Try
     End Sub
 
-    Private WithEvents processStatusUpdater As New usynL.ProgressReporter(False)
+    Private WithEvents processStatusUpdater As New WizardViews.ProgressReporter(False)
     ''' <summary>
     ''' Fills the combos for the two refresh requests posted by Load and by
     ''' EditTemplatesButton_Click. dtf rebuilds the user, domain, list-creation and permission
     ''' combos. fyd rebuilds the column combo and creates any missing default templates.
     ''' </summary>
     Private Sub processStatusUpdater_StatusChange(ByVal sender As Object, _
-        ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.StatusChange
+        ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.StatusChange
         Dim userInput As String
         userInput = e.StatusString
         Select Case userInput

@@ -3,8 +3,8 @@ Imports Pelvera.XPlica
 Imports System.IO
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Namespace ExportWizard
-Public Class MetadataLookupPage : Inherits usynL.WizardPageBase
-    Implements usynL.IWizardPage
+Public Class MetadataLookupPage : Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IWizardPage
 
     Private settings As TaskSettings
 
@@ -20,39 +20,39 @@ Public Class MetadataLookupPage : Inherits usynL.WizardPageBase
 
 #Region "Properties"
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only on the last page, where there is no next view.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             Return Not (Navigator.PreviousViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Not (Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             Return False
         End Get
     End Property
 
     Private statusTextValue As String
-    Public Property StatusText() As String Implements usynL.IWizardPage.StatusText
+    Public Property StatusText() As String Implements WizardViews.IWizardPage.StatusText
         Get
             Return Me.statusTextValue
         End Get
@@ -530,7 +530,7 @@ Public Class MetadataLookupPage : Inherits usynL.WizardPageBase
     End Sub
 
 #Region "Properties"
-    Private WithEvents processStatusUpdater As usynL.ProgressReporter = New usynL.ProgressReporter(False)
+    Private WithEvents processStatusUpdater As WizardViews.ProgressReporter = New WizardViews.ProgressReporter(False)
 
     Private metadataSheetExists As Boolean = False
     Private rowCount As Long = 0
@@ -543,7 +543,7 @@ Public Class MetadataLookupPage : Inherits usynL.WizardPageBase
     ''' Runs when CheckMetadataSheet calls Start. The flag is reset to False first so that any
     ''' exception leaves the sheet reported as missing.
     ''' </summary>
-    Private Sub OnProcessStarted(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.ProcessStarted
+    Private Sub OnProcessStarted(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.ProcessStarted
 
         Me.metadataSheetExists = False
 

@@ -7,7 +7,7 @@ Namespace ExportWizard
 ''' </summary>
 ''' <remarks></remarks>
 Partial Friend Class SharePointOptionsPage
-    Implements usynL.IWizardPage
+    Implements WizardViews.IWizardPage
 
     ''' <summary>
     ''' Holds the task settings.
@@ -271,20 +271,20 @@ Partial Friend Class SharePointOptionsPage
         End Try
     End Sub
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             ' An empty PreviousViewName means there is no earlier page to go back to.
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only on the last page, where NextViewName is empty. It is
             ' therefore never offered together with Next.
@@ -292,13 +292,13 @@ Partial Friend Class SharePointOptionsPage
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             ' Going back does not validate this page.
             Return False

@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Namespace ExportWizard
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class SharePointViewsPage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -4,8 +4,8 @@ Imports Pelvera.XPlica.Exporting.Model
 
 Namespace ExportWizard
 Friend Class SharePointViewsPage
-    Inherits usynL.WizardPageBase
-    Implements usynL.IWizardPage
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IWizardPage
 
     Private taskSettings As TaskSettings
     Private metadata As MetadataSettings
@@ -20,7 +20,7 @@ Friend Class SharePointViewsPage
     ''' <summary>
     ''' This property return true, So that the wizard cancel button will be enabled.
     ''' </summary>
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
@@ -30,7 +30,7 @@ Friend Class SharePointViewsPage
     ''' This property return true or false based on either navigator object next view name
     ''' is a blank string. In both the cases, finish button will be enabled or disabled.
     ''' </summary>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only on the last page.
             Return Navigator.NextViewName = String.Empty
@@ -41,7 +41,7 @@ Friend Class SharePointViewsPage
     ''' This property return true or false based on either navigator object previous view name
     ''' is a blank string. In both the cases, back button will be enabled or disabled
     ''' </summary>
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             Return Not (Navigator.PreviousViewName = String.Empty)
         End Get
@@ -51,7 +51,7 @@ Friend Class SharePointViewsPage
     ''' This property return true or false based on either navigator object next view name
     ''' is a blank string. In both the cases, next button will be enabled or disabled.
     ''' </summary>
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Not (Navigator.NextViewName = String.Empty)
         End Get
@@ -60,7 +60,7 @@ Friend Class SharePointViewsPage
     ''' <summary>
     ''' This property is added for the to avoid the validation while click the back button.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             ' Back skips Validate, so the user can leave with an empty selection.
             Return False

@@ -8,7 +8,7 @@ Namespace ExportWizard
 ''' </summary>
 ''' <remarks></remarks>
 Public Class SiteSelectionPage
-    Implements usynL.IValidator
+    Implements WizardViews.IValidator
 
 
 #Region "Variable Declaration"
@@ -26,7 +26,7 @@ Public Class SiteSelectionPage
     ''' WithEvents lets processStatusUpdater_StatusChanged receive the requests started by
     ''' StartProcess.
     ''' </summary>
-    Private WithEvents processStatusUpdater As New usynL.ProgressReporter(True)
+    Private WithEvents processStatusUpdater As New WizardViews.ProgressReporter(True)
 
 #End Region
 
@@ -55,7 +55,7 @@ Public Class SiteSelectionPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IValidator.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IValidator.SupportsCancel
         Get
             Return True
         End Get
@@ -68,7 +68,7 @@ Public Class SiteSelectionPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IValidator.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IValidator.SupportsFinish
         Get
             ' Finish is offered only on the last view, when there is no next view name.
             Return Me.Navigator.NextViewName = String.Empty
@@ -82,7 +82,7 @@ Public Class SiteSelectionPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IValidator.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IValidator.SupportsBack
         Get
             Return Not (Me.Navigator.PreviousViewName = String.Empty)
         End Get
@@ -95,7 +95,7 @@ Public Class SiteSelectionPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IValidator.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IValidator.SupportsNext
         Get
             Return Not Me.Navigator.NextViewName = String.Empty
         End Get
@@ -108,7 +108,7 @@ Public Class SiteSelectionPage
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IValidator.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IValidator.ValidateOnBack
         Get
             ' Going back skips Validate, so the user can leave this page with an empty grid.
             Return False
@@ -277,7 +277,7 @@ Public Class SiteSelectionPage
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub processStatusUpdater_StatusChanged(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.StatusChanged
+    Private Sub processStatusUpdater_StatusChanged(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.StatusChanged
         Try
             processStatusUpdater.SetBusy(True)
             processStatusUpdater.SetProgressVisible(True)
@@ -304,7 +304,7 @@ Public Class SiteSelectionPage
     ''' <param name="sKey"></param>
     ''' <remarks></remarks>
     Private Sub StartStatusProcess(ByVal objNode As System.Windows.Forms.TreeNode, ByVal sKey As String)
-        processStatusUpdater = New usynL.ProgressReporter(False)
+        processStatusUpdater = New WizardViews.ProgressReporter(False)
         Me.Refresh()
         processStatusUpdater.StartProcess(Me, sKey, objNode)
         processStatusUpdater = Nothing

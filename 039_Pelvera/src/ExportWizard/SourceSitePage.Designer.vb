@@ -1,4 +1,4 @@
-Imports usynL
+Imports WizardViews
 
 Namespace ExportWizard
   <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _

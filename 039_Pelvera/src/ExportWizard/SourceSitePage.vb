@@ -4,7 +4,7 @@ Imports System.ServiceModel
 Imports Pelvera.XPlica.Exporting.Model
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SharePoint.Remoting.RequestManagement
-Imports usynL
+Imports WizardViews
 #End Region
 
 Namespace ExportWizard

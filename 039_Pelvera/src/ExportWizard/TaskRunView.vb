@@ -3,7 +3,7 @@ Namespace ExportWizard
 ''' Wizard page that runs the export task and opens its activity log.
 ''' </summary>
 Public Class TaskRunView
-    Implements usynL.IWizardView, AppHost.IActivityLogNode
+    Implements WizardViews.IWizardView, AppHost.IActivityLogNode
 
 
     Private _taskName As String
@@ -27,32 +27,32 @@ Public Class TaskRunView
 
     End Sub
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardView.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardView.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardView.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardView.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardView.SupportsFinish
         Get
             ' An empty next view name marks this as the last page, so Finish replaces Next.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardView.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardView.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardView.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardView.ValidateOnBack
         Get
             Return False
         End Get

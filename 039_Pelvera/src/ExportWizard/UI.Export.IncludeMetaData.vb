@@ -8,11 +8,11 @@ Namespace ExportWizard
 ''' writes them back in Save.
 ''' </summary>
 Friend Class SharePointColumnsPage
-    Implements usynL.IWizardPage
+    Implements WizardViews.IWizardPage
 
     Private ReadOnly exportTaskSettings As TaskSettings
     Private ReadOnly lookupSettings As LookupDataFile
-    Private WithEvents processStatusUpdater As New usynL.ProgressReporter(False)
+    Private WithEvents processStatusUpdater As New WizardViews.ProgressReporter(False)
     Friend Sub New(ByVal name As String, ByVal settings As TaskSettings)
         MyBase.New(name)
         exportTaskSettings = settings
@@ -24,24 +24,24 @@ Friend Class SharePointColumnsPage
         Me.TemplateInfoIcon.Image = New System.Drawing.Icon(SystemIcons.Information, 16, 16).ToBitmap()
     End Sub
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only on the last page.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             Return (Navigator.PreviousViewName <> String.Empty)
         End Get
     End Property
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return (Navigator.NextViewName <> String.Empty)
         End Get
@@ -49,7 +49,7 @@ Friend Class SharePointColumnsPage
     ''' <summary>
     ''' Going back does not run Validate, so an empty custom list does not block Back.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             Return False
         End Get
@@ -255,7 +255,7 @@ Friend Class SharePointColumnsPage
             TemplateComboBox.SelectedIndex = 0
         End If
     End Sub
-    Private Sub processStatusUpdater_StatusChanged(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.StatusChanged
+    Private Sub processStatusUpdater_StatusChanged(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.StatusChanged
         Select Case e.GetStatus()
             Case Strings2.GetLoadTemplatesStatus()
                 Try

@@ -1,7 +1,7 @@
 Namespace ExportWizard
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Friend Class WebPartsPage
-        Inherits usynL.WizardPageBase
+        Inherits WizardViews.WizardPageBase
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -1,6 +1,6 @@
 Namespace ExportWizard
     Partial Friend Class WebPartsPage
-        Implements usynL.IWizardPage
+        Implements WizardViews.IWizardPage
 
         Private mTask As Pelvera.XPlica.Exporting.Model.TaskSettings
         Private mBulkWebParts As Pelvera.XPlica.Exporting.Model.BulkWebParts
@@ -14,31 +14,31 @@ Namespace ExportWizard
             InitializeComponent()
         End Sub
 
-        Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+        Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
             Get
                 Return True
             End Get
         End Property
 
-        Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+        Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
             Get
                 Return Navigator.NextViewName = String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+        Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
             Get
                 Return Navigator.PreviousViewName <> String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+        Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
             Get
                 Return Navigator.NextViewName <> String.Empty
             End Get
         End Property
 
-        Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+        Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
             Get
                 Return False
             End Get

@@ -1,4 +1,4 @@
-Imports usynL
+Imports WizardViews
 Namespace MetadataViewer
 Partial Public Class MetadataBrowserForm
     Inherits Form

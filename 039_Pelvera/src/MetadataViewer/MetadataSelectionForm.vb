@@ -1,6 +1,6 @@
 Imports System.IO
 Imports ExportWizard
-Imports usynL
+Imports WizardViews
 
 Namespace MetadataViewer
 Partial Public Class MetadataSelectionForm

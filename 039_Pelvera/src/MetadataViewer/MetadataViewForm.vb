@@ -39,7 +39,7 @@ Public Class MetadataViewForm
     End Sub
 
 #Region "Private properties"
-    Private WithEvents processStatusUpdater As New usynL.ProgressReporter(True)
+    Private WithEvents processStatusUpdater As New WizardViews.ProgressReporter(True)
 #End Region
 
 #Region " Form Load "
@@ -51,7 +51,7 @@ Public Class MetadataViewForm
 #End Region
 
 #Region " UpdateStatus "
-    Private Sub UpdateStatus(ByVal sender As Object, ByVal e As usynL.CancelStatusEventArgs) Handles processStatusUpdater.Cancel
+    Private Sub UpdateStatus(ByVal sender As Object, ByVal e As WizardViews.CancelStatusEventArgs) Handles processStatusUpdater.Cancel
         IsCanceled = True
     End Sub
 
@@ -62,7 +62,7 @@ Public Class MetadataViewForm
     ''' Fills the grid from SourceTable. Grid calls go through Invoke when needed, so this can run
     ''' off the UI thread. Errors are logged, not rethrown.
     ''' </summary>
-    Private Sub FillGrid(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.AsyncFunc
+    Private Sub FillGrid(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.AsyncFunc
         Dim i As Integer = 0
         Dim d As Double = 1000
         Try

@@ -11,7 +11,7 @@ Public Class ProfileManagerForm
     ''' PerformTask raises RunTask with the given task name, which must match a Case in
     ''' processStatusUpdater_RunTask or nothing runs.
     ''' </summary>
-    Private WithEvents processStatusUpdater As New usynL.ProgressReporter(False)
+    Private WithEvents processStatusUpdater As New WizardViews.ProgressReporter(False)
 
 #Region " Construction "
 
@@ -62,7 +62,7 @@ Public Class ProfileManagerForm
             processStatusUpdater.ChangeText(Strings2.GetLoadingProfilesText(), 0)
 
             ' Lock the control to avoid flickering.
-            usynL.NativeMethods.LockWindowUpdate(ProfileList.Handle)
+            WizardViews.NativeMethods.LockWindowUpdate(ProfileList.Handle)
 
             ' Clear the items if they exist.
             ProfileList.Items.Clear()
@@ -73,7 +73,7 @@ Public Class ProfileManagerForm
             Logging.LogManager.GetLogger().WriteToLog(Strings2.GetProfileManagerFormName(), Strings2.GetLogSource(), ex.Message)
         Finally
             ' Remove lock.
-            usynL.NativeMethods.LockWindowUpdate(IntPtr.Zero)
+            WizardViews.NativeMethods.LockWindowUpdate(IntPtr.Zero)
             ProfileList.Refresh()
             processStatusUpdater.ChangeText(Strings2.GetLoadingProfilesText(), 100)
         End Try
@@ -204,7 +204,7 @@ Public Class ProfileManagerForm
 
     End Sub
 
-    Private Sub processStatusUpdater_RunTask(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.RunTask
+    Private Sub processStatusUpdater_RunTask(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.RunTask
 
         ' Tasks are matched by name; an unknown name runs nothing.
         Dim task As String = e.GetTaskName()

@@ -1,5 +1,5 @@
 Imports ActivityLogExport
-Imports usynL
+Imports WizardViews
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.SharePoint.Remoting.UI
 Imports Pelvera.XPlica.Exporting.Model

@@ -8,7 +8,7 @@ Namespace MetadataViewer
 Public Class SharePointSettingsForm
 
     Public Delegate Function ExportResponseCallback(ByVal response As Object) As String
-    Private WithEvents processStatusUpdater As New usynL.ProgressReporter(False)
+    Private WithEvents processStatusUpdater As New WizardViews.ProgressReporter(False)
 
     Dim ChannelFactory As System.ServiceModel.ChannelFactory(Of ISharePointAgent) = Nothing
 
@@ -69,7 +69,7 @@ Public Class SharePointSettingsForm
     ''' handler compares the status text to pick the source or target side, and ignores any other
     ''' status.
     ''' </summary>
-    Private Sub OnStatusChanged(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.StatusChanged
+    Private Sub OnStatusChanged(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.StatusChanged
 
 
         If e.GetStatus().Equals(ExportWizard.Strings2.GetConnectSourceStatus()) Then

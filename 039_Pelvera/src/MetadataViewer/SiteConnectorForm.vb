@@ -4,7 +4,7 @@ Imports System.IO
 Imports System.Net
 Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.XPlica.UIManagement
-Imports usynL
+Imports WizardViews
 
 Namespace MetadataViewer
 Public Partial Class SiteConnectorForm

@@ -1,7 +1,7 @@
 Namespace TaskWizards
 Partial Public Class TaskWizardForm
 
-    Friend WithEvents Navigator As usynL.ExportViewBase
+    Friend WithEvents Navigator As WizardViews.ExportViewBase
     Dim taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
     Public Sub New()
         InitializeComponent()
@@ -11,7 +11,7 @@ Partial Public Class TaskWizardForm
         Navigator.Navigate("Next")
     End Sub
     Private Sub BackButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackButton.Click
-        Navigator.Navigate(usynL.ExportViewBase.BACK)
+        Navigator.Navigate(WizardViews.ExportViewBase.BACK)
     End Sub
 
     Private Sub TaskCancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TaskCancelButton.Click
@@ -24,7 +24,7 @@ Partial Public Class TaskWizardForm
     ''' <summary>
     ''' Runs on every view change; when there is no view, only Cancel stays enabled.
     ''' </summary>
-    Private Sub View_ViewChanged(ByVal sender As Object, ByVal e As usynL.NavigatorStateEventArgs) Handles Navigator.ViewChanged
+    Private Sub View_ViewChanged(ByVal sender As Object, ByVal e As WizardViews.NavigatorStateEventArgs) Handles Navigator.ViewChanged
         ' Alter banner according to new view. Enable or disable navigation buttons
         BannerTitleLabel.Text = e.Title
         BannerDescriptionLabel.Text = e.Description
@@ -46,10 +46,10 @@ Partial Public Class TaskWizardForm
         End If
         ' AttachedView must be a WizardView or Nothing, or this cast throws; Nothing stays Nothing
         ' and counts as no view.
-        Dim ob As usynL.WizardView = CType(e.AttachedView, usynL.WizardView)
+        Dim ob As WizardViews.WizardView = CType(e.AttachedView, WizardViews.WizardView)
         ' On the progress, summary, filter and mapping views Enter must not trigger Next, so the
         ' accept button is cleared and Enter goes to the focused control.
-        If ob Is Nothing OrElse (ob.ViewName = usynL.WizardView.GetProgressViewName() Or ob.ViewName = usynL.WizardView.GetSummaryViewName() Or ob.ViewName = usynL.WizardView.GetFilterViewName() Or ob.ViewName = usynL.WizardView.GetMappingViewName()) Then
+        If ob Is Nothing OrElse (ob.ViewName = WizardViews.WizardView.GetProgressViewName() Or ob.ViewName = WizardViews.WizardView.GetSummaryViewName() Or ob.ViewName = WizardViews.WizardView.GetFilterViewName() Or ob.ViewName = WizardViews.WizardView.GetMappingViewName()) Then
             Me.AcceptButton = CType(Nothing, System.Windows.Forms.IButtonControl)
         Else
             Me.AcceptButton = CType(NextButton, System.Windows.Forms.IButtonControl)

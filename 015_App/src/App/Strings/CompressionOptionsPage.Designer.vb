@@ -1,7 +1,7 @@
 Namespace App.Strings
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class CompressionOptionsPage
-    Inherits usynL.FormView
+    Inherits WizardViews.FormView
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -1,7 +1,7 @@
 Namespace App.Strings
 Public Partial Class CompressionOptionsPage
-    Inherits usynL.FormView
-    Implements usynL.IWizardStep
+    Inherits WizardViews.FormView
+    Implements WizardViews.IWizardStep
 
     Private ReadOnly taskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
 
@@ -16,31 +16,31 @@ Public Partial Class CompressionOptionsPage
 
     End Sub
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardStep.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardStep.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardStep.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardStep.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardStep.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardStep.SupportsFinish
         Get
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardStep.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardStep.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardStep.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardStep.ValidateOnBack
         Get
             Return False
         End Get

@@ -1,7 +1,7 @@
 Imports Pelvera.DocKIT.AllList.Updating.Model
 Namespace App.MetadataPages
 Partial Public Class CredentialsWizardPage
-    Implements usynL.IWizardPage
+    Implements WizardViews.IWizardPage
 
     Private currentTaskSettings As TaskSettings
     Private contextUserName As String
@@ -15,25 +15,25 @@ Partial Public Class CredentialsWizardPage
         Me.InitializeComponent()
     End Sub
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             Return Me.Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             Return Me.Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Me.Navigator.NextViewName <> String.Empty
         End Get
@@ -42,7 +42,7 @@ Partial Public Class CredentialsWizardPage
     ''' <summary>
     ''' Going back skips Validate, so no warning dialogs appear on Back.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             Return False
         End Get

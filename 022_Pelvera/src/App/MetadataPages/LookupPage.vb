@@ -4,7 +4,7 @@ Imports Pelvera.SharePoint.Remoting
 Imports System.IO
 Namespace App.MetadataPages
 Partial Public Class LookupPage
-    Implements usynL.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
 
 #Region "Declarations"
     Private lookup As LookUpInfo
@@ -16,7 +16,7 @@ Partial Public Class LookupPage
     Dim lstGetDeletesAndUpdates As New List(Of String)
     Private suppressEvents As Boolean = False
     Private lastError As String = String.Empty
-    Private WithEvents taskRunner As New usynL.BackgroundTaskRunner(False)
+    Private WithEvents taskRunner As New WizardViews.BackgroundTaskRunner(False)
     Private lookupSucceeded As Boolean = False
     Private rowCount As Long = 0
     Private _displayName As String
@@ -549,7 +549,7 @@ Partial Public Class LookupPage
         or5bxZ()
     End Sub
 
-    Private Sub TaskRunner_DoWork(ByVal sender As Object, ByVal e As usynL.TaskEventArgs) Handles taskRunner.DoWork
+    Private Sub TaskRunner_DoWork(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles taskRunner.DoWork
         Dim taskName As String = e.jpY74()
         ' Only the lookup task is handled here. lookupSucceeded and lastError are reset first so
         ' LoadLookupData never reads the result of an earlier run.

@@ -3,7 +3,7 @@ Imports Pelvera.DocKIT.AllList.Updating.Model
 
 Namespace App.MetadataPages
 Partial Public Class MetadataPage
-    Implements usynL.IFormView
+    Implements WizardViews.IFormView
 
 #Region "Properties"
     Dim m_MetadataColumns As List(Of String) = New List(Of String)
@@ -12,7 +12,7 @@ Partial Public Class MetadataPage
     Dim UpdateOptions As List(Of String) = New List(Of String)
     Private IsClickedByUser As Boolean = False
     Private ErrorMessage As String = String.Empty
-    Private WithEvents ProgressRunner As usynL.BackgroundTaskRunner = New usynL.BackgroundTaskRunner(False)
+    Private WithEvents ProgressRunner As WizardViews.BackgroundTaskRunner = New WizardViews.BackgroundTaskRunner(False)
     Private VerifyStatus As Boolean = False
     Private TotalProcessCount As Long = 0
     Private m_Task As Pelvera.DocKIT.AllList.Updating.Model.TaskSettings
@@ -31,32 +31,32 @@ Partial Public Class MetadataPage
 #Region "ClientArea"
 
 #Region "IWizardForm Implementation"
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IFormView.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IFormView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IFormView.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IFormView.SupportsFinish
         Get
             ' Finish is offered only on the last page, when there is no next view.
             Return (Me.Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IFormView.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IFormView.SupportsBack
         Get
             Return (Me.Navigator.PreviousViewName <> String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IFormView.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IFormView.SupportsNext
         Get
             Return (Me.Navigator.NextViewName <> String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IFormView.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IFormView.ValidateOnBack
         Get
             Return False
         End Get
@@ -682,7 +682,7 @@ Partial Public Class MetadataPage
         RefreshOptions()
     End Sub
 
-    Private Sub ProgressRunner_DoWork(ByVal sender As Object, ByVal e As usynL.TaskEventArgs) Handles ProgressRunner.DoWork
+    Private Sub ProgressRunner_DoWork(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles ProgressRunner.DoWork
         ' Both results are cleared before each run, so a failure cannot leave the status or
         ' message from the previous file in place.
         VerifyStatus = False

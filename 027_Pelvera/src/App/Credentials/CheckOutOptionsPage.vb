@@ -108,7 +108,7 @@ Friend Class CheckOutOptionsPage
 
     Private Sub EditButtonClick( _
             ByVal sender As Object, ByVal e As EventArgs) Handles EditButton.Click
-        Dim dataEnterControl As usynL.FieldEditorDialog = Nothing
+        Dim dataEnterControl As WizardViews.FieldEditorDialog = Nothing
         Dim nofile As Collections.Generic.Dictionary(Of String, String) = Nothing
         Try
             nofile = New Collections.Generic.Dictionary(Of String, String)
@@ -130,7 +130,7 @@ Friend Class CheckOutOptionsPage
             End If
             ' The date is taken when the dialog opens, in the current culture's format.
             nofile.Add(App.Wizard.Strings2.DateTimeKey, Date.Now.ToString())
-            dataEnterControl = New usynL.FieldEditorDialog(App.Wizard.Strings2.MacroFieldTitle, _
+            dataEnterControl = New WizardViews.FieldEditorDialog(App.Wizard.Strings2.MacroFieldTitle, _
                 ReasonTextBox.Text, _
                 nofile)
             dataEnterControl.EnableMacroFields(True)

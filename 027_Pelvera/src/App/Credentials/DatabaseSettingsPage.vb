@@ -1,5 +1,5 @@
 Imports Pelvera.Windows.Application.UI
-Imports usynL
+Imports WizardViews
 Imports Dialogs
 Namespace App.Credentials
 Partial Friend Class DatabaseSettingsPage

@@ -27,7 +27,7 @@ Friend Class FillInFieldPage
     ''' The Completed handler only acts on the Strings2.AboutToFillValues command. Starts with any
     ''' other command load nothing in this class.
     ''' </summary>
-    Private WithEvents LoadTask As New usynL.BackgroundTask(False)
+    Private WithEvents LoadTask As New WizardViews.BackgroundTask(False)
     Private isTestConnection As Boolean = False
     Private _keyID As Int64 = 0
     ''' <summary>
@@ -297,7 +297,7 @@ Friend Class FillInFieldPage
     ''' isTestConnection is reset before loading so an exception leaves it False. The page path is
     ''' passed lowercased, with the selected sheet name, which is empty for non-Excel files.
     ''' </summary>
-    Private Sub LoadTask_Completed(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs) Handles LoadTask.Completed
+    Private Sub LoadTask_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles LoadTask.Completed
         Dim column As DataColumn
         Dim command As String = e.Command
         If command = Strings2.AboutToFillValues Then

@@ -14,7 +14,7 @@ Partial Friend Class ImportMappingPage
     ''' constructor is only used until the page is first shown.
     ''' </summary>
     Private context As SourceModels.WizardContext
-    Private WithEvents loader As New usynL.BackgroundTask(False)
+    Private WithEvents loader As New WizardViews.BackgroundTask(False)
     Private firstRowCount As Integer = 0
     Private secondRowCount As Integer = 0
     Private currentMapping As Pelvera.DocKIT.Controls.MappingSettings
@@ -272,7 +272,7 @@ Partial Friend Class ImportMappingPage
 	''' <summary>
 	''' Handles both load tasks, told apart by task name; any other name is ignored.
 	''' </summary>
-	Private Sub Loader_TaskCompleted(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs) Handles loader.TaskCompleted
+	Private Sub Loader_TaskCompleted(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles loader.TaskCompleted
 		Dim taskName As String = e.GetTaskName()
 		If taskName = Strings2.LoadMappingsTaskName Then
 			Try

@@ -580,7 +580,7 @@ Friend Class ImportSourcePage
         ClearError(ColumnCheckList)
     End Sub
 
-    Private Sub LoadTask_DoWork(ByVal sender As System.Object, ByVal e As usynL.ProgressEventArgs) Handles LoadTask.DoWork
+    Private Sub LoadTask_DoWork(ByVal sender As System.Object, ByVal e As WizardViews.ProgressEventArgs) Handles LoadTask.DoWork
         ' Reset first so that a failed or interrupted read reports not loaded.
         dataLoaded = False
         Try
@@ -878,7 +878,7 @@ Friend Class ImportSourcePage
     Private suppressItemCheck As Boolean = False
     Private sheetNames As New List(Of String)
     Private isBrowsing As Boolean = False
-    Private WithEvents LoadTask As New usynL.BackgroundTask(False, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.WithWaitDialog)
+    Private WithEvents LoadTask As New WizardViews.BackgroundTask(False, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.WithWaitDialog)
     Private dataLoaded As Boolean = False
     Private rowCount As Long = 0
 

@@ -142,13 +142,13 @@ Namespace App.Credentials
             P_IsPageModified = True
         End Sub
 
-        Private WithEvents backgroundTask As New usynL.BackgroundTask(False, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.NewThread)
+        Private WithEvents backgroundTask As New WizardViews.BackgroundTask(False, Pelvera.Windows.Application.UI.ProcessStartThreadUsage.NewThread)
 
         ''' <summary>
         ''' For a load, metadata tasks are read first. Source tasks are then reloaded when source
         ''' lists are chosen, or when the source table is still empty.
         ''' </summary>
-        Private Sub backgroundTask_Completed(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs) Handles backgroundTask.BackgroundTaskCompleted
+        Private Sub backgroundTask_Completed(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles backgroundTask.BackgroundTaskCompleted
             isTaskRunning = False
             Select Case e.P_MessageID
                 Case Strings2.LoadTasksMessageId()
@@ -185,7 +185,7 @@ Namespace App.Credentials
         ''' <summary>
         ''' The start is never cancelled.
         ''' </summary>
-        Private Sub backgroundTask_Starting(ByVal sender As Object, ByVal e As usynL.TaskStartingEventArgs) Handles backgroundTask.TaskStarting
+        Private Sub backgroundTask_Starting(ByVal sender As Object, ByVal e As WizardViews.TaskStartingEventArgs) Handles backgroundTask.TaskStarting
             isTaskRunning = True
             e.SetCancel(False)
         End Sub

@@ -1,6 +1,6 @@
 #Region " Imports "
 
-Imports usynL
+Imports WizardViews
 Imports ExportWizard
 Imports Pelvera.XPlica.Exporting.Model
 Imports Pelvera.XPlica

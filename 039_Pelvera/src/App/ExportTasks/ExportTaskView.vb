@@ -2,7 +2,7 @@ Imports Pelvera.XPlica.Client
 Imports Pelvera.Windows.Management
 Imports Pelvera.XPlica
 Imports System.Net
-Imports usynL
+Imports WizardViews
 Imports ExportWizard
 Imports ActivityLogExport
 

@@ -3,7 +3,7 @@ Imports System.ComponentModel
 Namespace App.Export.Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class BatchSourcePage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

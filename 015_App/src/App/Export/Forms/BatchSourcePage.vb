@@ -10,9 +10,9 @@ Imports Pelvera.SPListX.Exporting.Model
 Namespace App.Export.Forms
 Public Class BatchSourcePage
 
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
-    Implements usynL.IMetadataFileView
+    Implements WizardViews.IMetadataFileView
 
 
     ''' <summary>
@@ -226,7 +226,7 @@ Public Class BatchSourcePage
     Dim ipDomainUserName As String
 
     <[ReadOnly](True)> _
-    Public ReadOnly Property UserName() As String Implements usynL.IMetadataFileView.UserName
+    Public ReadOnly Property UserName() As String Implements WizardViews.IMetadataFileView.UserName
         Get
             Return ipDomainUserName
         End Get
@@ -234,7 +234,7 @@ Public Class BatchSourcePage
 
     Dim ipDomainName As String
     <[ReadOnly](True)> _
-    Public ReadOnly Property DomainName() As String Implements usynL.IMetadataFileView.DomainName
+    Public ReadOnly Property DomainName() As String Implements WizardViews.IMetadataFileView.DomainName
         Get
             Return ipDomainName
         End Get
@@ -242,7 +242,7 @@ Public Class BatchSourcePage
 
     Dim ipPassword As String
     <[ReadOnly](True)> _
-    Public ReadOnly Property Password() As Integer Implements usynL.IMetadataFileView.Password
+    Public ReadOnly Property Password() As Integer Implements WizardViews.IMetadataFileView.Password
         Get
             Return ipPassword
         End Get
@@ -512,12 +512,12 @@ Public Class BatchSourcePage
         End Try
     End Sub
 
-    Private WithEvents processStatusUpdater As New usynL.StatusUpdater(False)
+    Private WithEvents processStatusUpdater As New WizardViews.StatusUpdater(False)
 
     Dim loadSucceeded As Boolean = False
 
     Dim recordCount As Int64 = 0
-    Private Sub processStatusUpdater_DoProcess(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs) Handles processStatusUpdater.InvokeProcess
+    Private Sub processStatusUpdater_DoProcess(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles processStatusUpdater.InvokeProcess
         ' Reset before the try block, so an exception or a failed reader leaves the button
         ' disabled.
         loadSucceeded = False

@@ -1,7 +1,7 @@
 Namespace App.Export.Forms
 Partial Public Class CompressionOptionPage
-    Inherits usynL.WizardPageBase
-    Implements usynL.IView
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IView
 
     Private taskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
 
@@ -19,32 +19,32 @@ Partial Public Class CompressionOptionPage
 
 #Region " IView Implementation "
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IView.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IView.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IView.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IView.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IView.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IView.SupportsFinish
         Get
             ' Finish is offered only on the last page, where there is no next view.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IView.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IView.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IView.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IView.ValidateOnBack
         Get
             Return False
         End Get

@@ -1,7 +1,7 @@
 Namespace App.Export.Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ExportFolderSettingsPage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -5,8 +5,8 @@ Imports Pelvera.Windows.Application
 
 Namespace App.Export.Forms
 Partial Friend Class ExportFolderSettingsPage
-    Inherits usynL.WizardPageBase
-    Implements usynL.IWizardPage
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IWizardPage
 
 #Region "Module Level Variables "
     Private m_ExportTask As TaskSettings
@@ -34,32 +34,32 @@ Partial Friend Class ExportFolderSettingsPage
 
 #Region " Wizard page properties "
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only on the last page, where no next view exists.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             Return Not (Navigator.PreviousViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Not (Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             ' Back skips Validate, so an invalid pattern does not block moving backwards.
             Return False

@@ -419,12 +419,12 @@ Namespace App.Export.Forms
 
         End Function
 
-        Private WithEvents processStatusUpdater As New usynL.StatusUpdater(True)
+        Private WithEvents processStatusUpdater As New WizardViews.StatusUpdater(True)
 
         ''' <summary>
         ''' A callback method for UI to refresh progress status.
         '''  </summary>
-        Private Sub ProcessStatusUpdater_StatusChanged(ByVal s As Object, ByVal e As usynL.ProgressEventArgs) _
+        Private Sub ProcessStatusUpdater_StatusChanged(ByVal s As Object, ByVal e As WizardViews.ProgressEventArgs) _
         Handles processStatusUpdater.StatusChanged
             Try
                 Dim rootPath As String
@@ -463,7 +463,7 @@ Namespace App.Export.Forms
         Private Sub RefreshStatus(ByVal node As TreeNode, ByVal [event] As String)
             ' Assigning the WithEvents field moves the Handles subscription to the new instance,
             ' so the report below reaches ProcessStatusUpdater_StatusChanged.
-            processStatusUpdater = New usynL.StatusUpdater(True)
+            processStatusUpdater = New WizardViews.StatusUpdater(True)
             Me.Refresh()
 
             processStatusUpdater.ReportStatus(Me, [event], node)

@@ -7,7 +7,7 @@ Namespace App.Export.Forms
 ''' choices in the task settings it was given.
 ''' </summary>
 Friend Class ExportOptionsPage2
-    Implements usynL.IPage
+    Implements WizardViews.IPage
 
 #Region "Class Level Variables"
 
@@ -38,26 +38,26 @@ Friend Class ExportOptionsPage2
 
 #Region "IPage Properties"
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IPage.SupportsBack
         Get
             Return (Navigator.PreviousViewName <> String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IPage.SupportsFinish
         Get
             ' Finish is offered only on the last page, which has no next view.
             Return (Navigator.NextViewName = String.Empty)
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IPage.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
@@ -66,7 +66,7 @@ Friend Class ExportOptionsPage2
     ''' <summary>
     ''' Going back skips validation, so the user can leave with an empty name list.
     ''' </summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IPage.ValidateOnBack
         Get
             Return False
         End Get

@@ -6,8 +6,8 @@ Namespace App.Export.Forms
 ''' step: DisplayText for the user and InternalText for the stored query.
 ''' </summary>
 Friend Class ExportRulesPage
-    Inherits usynL.WizardPageBase
-    Implements usynL.IWizardPage
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IWizardPage
 
     Private taskSettings As TaskSettings
     Private listRuleSettings As ListRuleSettings
@@ -1041,33 +1041,33 @@ Friend Class ExportRulesPage
         End Try
         Return dateParsed
     End Function
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             ' Back is offered only when the navigator has a previous view.
             Return Not Navigator.PreviousViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only on the last page, when there is no next view.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Not Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             ' Going back does not run Validate, so incomplete rules can be left behind that way.
             Return False

@@ -2,9 +2,9 @@ Imports Pelvera.Windows.Management
 Imports Pelvera.Windows.Application
 Namespace App.Export.Forms
 Friend Class MetadataColumnsPage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
-    Implements usynL.IWizardPage
+    Implements WizardViews.IWizardPage
 
 #Region "Fields"
 
@@ -24,32 +24,32 @@ Friend Class MetadataColumnsPage
         Me.UserDefinedColumnsPictureBox.Image = New Icon(SystemIcons.Information, 16, 16).ToBitmap()
     End Sub
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             ' Finish is offered only when this page has no next view.
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             Return Navigator.PreviousViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             Return Navigator.NextViewName <> String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             ' Going back skips Validate, so an empty column list does not block leaving the page
             ' backwards.

@@ -1,7 +1,7 @@
 Namespace App.Export.Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MetadataOptionsPage
-    Inherits Global.usynL.WizardPageBase
+    Inherits Global.WizardViews.WizardPageBase
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

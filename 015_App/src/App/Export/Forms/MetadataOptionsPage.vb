@@ -1,4 +1,4 @@
-Imports usynL
+Imports WizardViews
 Imports Lst=Pelvera.SPListX.Exporting.Model.MetadataOptions
 Imports Pelvera.SPListX.Exporting.Model
 Imports Pelvera.Windows.Application.UI
@@ -12,7 +12,7 @@ Namespace App.Export.Forms
 ''' alternate column names.
 ''' </summary>
 Public Class MetadataOptionsPage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
     Implements IWizardPage
 
     Private exportTask As TaskSettings

@@ -1,6 +1,6 @@
 Namespace App.Export.Forms
 Partial Class PermissionOptionsPage
-    Implements usynL.IWizardView
+    Implements WizardViews.IWizardView
 
     'Task settings holding the permission options of the export.
     Private _taskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings
@@ -27,7 +27,7 @@ Partial Class PermissionOptionsPage
     '\<summary>
     '\Supports back option
     '\</summary>
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardView.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardView.SupportsBack
         Get
             Return (Me.Navigator.PreviousViewName <> String.Empty)
         End Get
@@ -36,7 +36,7 @@ Partial Class PermissionOptionsPage
     '\<summary>
     '\Supports cancel option
     '\</summary>
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardView.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardView.SupportsCancel
         Get
             Return True
         End Get
@@ -45,7 +45,7 @@ Partial Class PermissionOptionsPage
     '\<summary>
     '\Supports Finish option
     '\</summary>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardView.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardView.SupportsFinish
         Get
             ' Finish is offered only on the last page, so Finish and Next are never both
             ' available.
@@ -56,7 +56,7 @@ Partial Class PermissionOptionsPage
     '\<summary>
     '\Supports next option
     '\</summary>
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardView.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardView.SupportsNext
         Get
             Return (Me.Navigator.NextViewName <> String.Empty)
         End Get
@@ -65,7 +65,7 @@ Partial Class PermissionOptionsPage
     '\<summary>
     '\Validate on back option
     '\</summary>
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardView.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardView.ValidateOnBack
         Get
             ' Going back skips Validate, so an empty level selection never blocks Back.
             Return False

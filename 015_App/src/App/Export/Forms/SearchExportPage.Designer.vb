@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports usynL
+Imports WizardViews
 Namespace App.Export.Forms
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Class SearchExportPage

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Net
 Imports ActivityReports
 Imports SearchResultsUI
-Imports usynL
+Imports WizardViews
 Imports Pelvera.SharePoint.Remoting
 Imports Pelvera.SPListX
 Imports Pelvera.SPListX.Exporting

@@ -1,4 +1,4 @@
-Imports usynL
+Imports WizardViews
 
 Imports Pelvera.SharePoint.Remoting.UI
 Imports Pelvera.SharePoint.Remoting.Search

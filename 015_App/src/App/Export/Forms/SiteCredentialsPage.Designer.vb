@@ -1,7 +1,7 @@
 Namespace App.Export.Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class SiteCredentialsPage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  

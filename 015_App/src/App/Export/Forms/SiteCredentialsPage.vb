@@ -15,8 +15,8 @@ Namespace App.Export.Forms
 ''' provider, so reordering the items changes what each index saves.
 ''' </summary>
 Public Class SiteCredentialsPage
-    Inherits usynL.WizardPageBase
-    Implements usynL.IWizardPage
+    Inherits WizardViews.WizardPageBase
+    Implements WizardViews.IWizardPage
 
     Private settings As TaskSettings
     Private _userName As String
@@ -37,7 +37,7 @@ Public Class SiteCredentialsPage
         InitializeComponent()
     End Sub
 
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.IWizardPage.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.IWizardPage.SupportsBack
         Get
             If Navigator.PreviousViewName = String.Empty Then
                 Return False
@@ -47,7 +47,7 @@ Public Class SiteCredentialsPage
         End Get
     End Property
 
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.IWizardPage.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.IWizardPage.SupportsNext
         Get
             If Navigator.NextViewName = String.Empty Then
                 Return False
@@ -60,7 +60,7 @@ Public Class SiteCredentialsPage
     ''' <summary>
     ''' Finish is offered only on the last page, when there is no next view.
     ''' </summary>
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.IWizardPage.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.IWizardPage.SupportsFinish
         Get
             If Navigator.NextViewName = String.Empty Then
                 Return True
@@ -70,13 +70,13 @@ Public Class SiteCredentialsPage
         End Get
     End Property
 
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.IWizardPage.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.IWizardPage.SupportsCancel
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.IWizardPage.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.IWizardPage.ValidateOnBack
         Get
             Return False
         End Get

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports usynL
+Imports WizardViews
 Imports Pelvera.SPListX
 Imports Pelvera.Windows.Management
 Imports Pelvera.Windows.Application

@@ -1,5 +1,5 @@
 Imports System.Globalization
-Imports usynL
+Imports WizardViews
 Imports Pelvera.Windows.Management
 Imports Pelvera.Windows.Application.UI
 Imports Pelvera.SPListX.Exporting.Model

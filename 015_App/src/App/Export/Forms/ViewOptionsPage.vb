@@ -2,7 +2,7 @@ Imports Pelvera.SPListX.Exporting.Model
 
 Namespace App.Export.Forms
 Friend Class ViewOptionsPage
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
 #Region " Friend Variables "
     Friend oTaskSettings As Pelvera.SPListX.Exporting.Model.TaskSettings

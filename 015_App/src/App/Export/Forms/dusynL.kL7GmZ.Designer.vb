@@ -4,7 +4,7 @@ Imports App.Export.Forms.ReportStrings
 Namespace App.Export.Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ExportOptionsPage3
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

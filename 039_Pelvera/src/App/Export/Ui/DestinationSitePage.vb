@@ -12,7 +12,7 @@ Public Class DestinationSitePage
     Private taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
     Private remoteSession As SiteConnection
     Private siteUrl As String
-    Private WithEvents ConnectionTask As New usynL.BackgroundTask(False)
+    Private WithEvents ConnectionTask As New WizardViews.BackgroundTask(False)
     Private errorMessage As String = String.Empty
     Private servicesInstalled As Boolean = False
     Private warningMessage As String = String.Empty
@@ -375,7 +375,7 @@ Public Class DestinationSitePage
 
     End Sub
 
-    Private Sub ConnectionTask_DoWork(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs) Handles ConnectionTask.DoWork
+    Private Sub ConnectionTask_DoWork(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles ConnectionTask.DoWork
 
         ConnectionTask.SetBusy(True)
 

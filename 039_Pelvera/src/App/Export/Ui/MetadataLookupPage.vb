@@ -11,7 +11,7 @@ Public Class MetadataLookupPage
 
     Private suppressCheckEvents As Boolean = False
     Private isBusy As Boolean = False
-    Private WithEvents worker As usynL.BackgroundTask = New usynL.BackgroundTask(False)
+    Private WithEvents worker As WizardViews.BackgroundTask = New WizardViews.BackgroundTask(False)
     Private lookupValid As Boolean = False
     Private rowCount As Long = 0
     Private taskSettings As Pelvera.XPlica.Exporting.Model.TaskSettings
@@ -832,7 +832,7 @@ Public Class MetadataLookupPage
     ''' Validates the selected sheet in the background
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub DoSpreadSheetAction(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs) Handles worker.DoWork
+    Private Sub DoSpreadSheetAction(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles worker.DoWork
         'default setting
         Me.lookupValid = False
 

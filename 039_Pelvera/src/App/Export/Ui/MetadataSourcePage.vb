@@ -282,11 +282,11 @@ Public Class MetadataSourcePage : Implements WizardFramework.IWizardPage
 
     End Sub
 
-    Private WithEvents validationTask As New usynL.BackgroundTask(False)
+    Private WithEvents validationTask As New WizardViews.BackgroundTask(False)
     Private isValid As Boolean = False
     Private metadataRowCount As Long = 0L
 
-    Private Sub ValidationTask_DoWork(ByVal sender As Object, ByVal e As usynL.ProgressEventArgs) Handles validationTask.DoWork
+    Private Sub ValidationTask_DoWork(ByVal sender As Object, ByVal e As WizardViews.ProgressEventArgs) Handles validationTask.DoWork
         isValid = False
         Try
             validationTask.SetStatusText(ResourceStrings.ValidatingStatus())

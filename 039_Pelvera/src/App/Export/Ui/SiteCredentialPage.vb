@@ -54,7 +54,7 @@ Partial Public Class SiteCredentialPage
 #End Region 'INavigable Implementation
 
 #Region "Private Variables"
-    Private WithEvents navigationWatcher As New usynL.BackgroundTask(False)
+    Private WithEvents navigationWatcher As New WizardViews.BackgroundTask(False)
 
     Private errorMessage As String = String.Empty
     Private statusMessage As String = String.Empty
@@ -423,7 +423,7 @@ Partial Public Class SiteCredentialPage
 #End Region
 
 #Region "Form Events"
-    Private Sub NavigationWatcher_DoWork(ByVal sender As System.Object, ByVal e As usynL.ProgressEventArgs) Handles navigationWatcher.DoWork
+    Private Sub NavigationWatcher_DoWork(ByVal sender As System.Object, ByVal e As WizardViews.ProgressEventArgs) Handles navigationWatcher.DoWork
 
         navigationWatcher.SetBusy(True)
 

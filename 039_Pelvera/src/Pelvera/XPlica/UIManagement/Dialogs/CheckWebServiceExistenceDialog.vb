@@ -28,7 +28,7 @@ Public Class CheckWebServiceExistenceDialog
     ''' Its PrepareToCheckStatus handler does the actual check. It fills the result fields that
     ''' VerifyButton_Click reads afterwards.
     ''' </summary>
-    Private WithEvents processStatusUpdater As usynL.ProgressReporter = New usynL.ProgressReporter(False)
+    Private WithEvents processStatusUpdater As WizardViews.ProgressReporter = New WizardViews.ProgressReporter(False)
     Private httpFactory As ChannelFactory(Of ISharePointAgent) = Nothing
     Private httpProxy As ISharePointAgent = Nothing
     Private _values As List(Of String) = New List(Of String)()
@@ -98,7 +98,7 @@ Public Class CheckWebServiceExistenceDialog
         End If
         Return validated
     End Function
-    Private Sub processStatusUpdater_PrepareToCheckStatus(ByVal sender As Object, ByVal e As usynL.StatusEventArgs) Handles processStatusUpdater.PrepareToCheckStatus
+    Private Sub processStatusUpdater_PrepareToCheckStatus(ByVal sender As Object, ByVal e As WizardViews.StatusEventArgs) Handles processStatusUpdater.PrepareToCheckStatus
 
         Try
             ' Used as the agent host below. If it is still empty after the service check, the

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Namespace Pelvera.XPlica.UIManagement.Wizards.Views
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class BulkGeneralSettingsView
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

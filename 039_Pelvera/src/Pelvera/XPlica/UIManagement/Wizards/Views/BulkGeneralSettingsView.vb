@@ -3,7 +3,7 @@ Imports Pelvera.Windows.Application.Logging
 Imports Pelvera.XPlica.Exporting.Model
 Namespace Pelvera.XPlica.UIManagement.Wizards.Views
 Partial Class BulkGeneralSettingsView
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
     Implements IWizardViewTransition
     Dim _taskSettings As TaskSettings
     Dim _bulkGeneralOptions As BulkGeneralSettings

@@ -1,7 +1,7 @@
 Namespace Pelvera.XPlica.UIManagement.Wizards.Views
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class BulkImportUserInfo
-	Inherits usynL.WizardPageBase
+	Inherits WizardViews.WizardPageBase
 
 	'Form overrides dispose to clean up the component list.
 	<System.Diagnostics.DebuggerNonUserCode()> _

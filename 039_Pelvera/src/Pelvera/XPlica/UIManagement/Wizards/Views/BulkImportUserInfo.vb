@@ -3,7 +3,7 @@ Imports Pelvera.Windows.Application.Logging
 
 Namespace Pelvera.XPlica.UIManagement.Wizards.Views
 Public Class BulkImportUserInfo
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
     Implements IWizardViewTransition
 
     Dim _taskSettings As XPlica.Exporting.Model.TaskSettings

@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
 ''' <summary>
 ''' Lifecycle contract for one wizard page; Validate reports whether its input is acceptable.
 ''' </summary>

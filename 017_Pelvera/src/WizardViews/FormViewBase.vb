@@ -1,9 +1,9 @@
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
-''' NavigatorBase under the page type of the usynL wizards: it creates its views as usynL.FormView.
+''' NavigatorBase under the page type of the WizardViews wizards: it creates its views as WizardViews.FormView.
 ''' FormViewBase names that creation CreateFormView again, so this class turns NavigatorBase's
 ''' call into CreatePage.
 ''' </summary>

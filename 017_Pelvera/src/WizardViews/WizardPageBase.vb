@@ -1,6 +1,6 @@
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' Base of the wizard pages: a FormView that the navigator shows, that reports its lifecycle as an

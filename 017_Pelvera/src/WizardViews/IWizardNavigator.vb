@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
 Public Interface IWizardNavigator
     Function CanMoveNext() As Boolean
     Function CanMoveBack() As Boolean

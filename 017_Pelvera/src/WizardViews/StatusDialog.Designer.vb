@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
     Partial Class StatusDialog
         Inherits System.Windows.Forms.Form
 

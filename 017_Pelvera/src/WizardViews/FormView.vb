@@ -1,7 +1,7 @@
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
-''' A wizard page as the usynL navigators (FormViewBase) create and cache it: the FormView of
+''' A wizard page as the WizardViews navigators (FormViewBase) create and cache it: the FormView of
 ''' Pelvera.Windows.Application.UI, plus ValidateView, which rechecks a page that is already built,
 ''' and the banner setters the page designers call.
 ''' </summary>

@@ -1,6 +1,6 @@
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' Names under which the wizard pages report their buttons. Each carries the navigator's
@@ -43,7 +43,7 @@ End Interface
 
 End Namespace
 
-Namespace usynL
+Namespace WizardViews
 
 Public Interface IViewEx
     Inherits IWizardViewTransition

@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
 Public Interface IDataExchangeView
 
     Sub DoDataExchange(ByVal info As Boolean)

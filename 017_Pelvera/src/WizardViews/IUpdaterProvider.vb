@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
 Public Interface IUpdaterProvider
     ''' <summary>
     ''' ReadOnly, so consumers can use the shared controller but cannot replace it.

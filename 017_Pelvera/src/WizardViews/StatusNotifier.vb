@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
     ''' <summary>
     ''' Status source that StatusDialogController hands to its StatusDialog: each update is
     ''' raised as ProcessStatusUpdate to the dialog that listens to it.

@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports System.Windows.Forms
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' The page base's title, description, message and button-refresh members under the names other

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' The page helpers under the (hashed) names that part 039's export wizard pages and part 022's schedule task pages call:

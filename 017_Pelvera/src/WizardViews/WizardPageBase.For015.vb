@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports System.Windows.Forms
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' The page base's warning, banner, error-clearing and re-show members under the names the list exporter's pages

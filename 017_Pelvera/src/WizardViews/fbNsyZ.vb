@@ -1,7 +1,7 @@
 Imports System.Threading
 Imports System.Resources
 
-Namespace usynL
+Namespace WizardViews
     Public Class StatusDialog
 
         Private WithEvents _updatableObject As IProcessStatusListener

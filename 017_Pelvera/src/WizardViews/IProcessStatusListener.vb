@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
 Public Interface IProcessStatusListener
 
     Sub OnProcessStatusUpdate(ByVal statusText As String)

@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
 ''' <summary>
 ''' Marked Obsolete, so any use produces a compiler warning.
 ''' </summary>

@@ -1,6 +1,6 @@
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
     'Class which provides start progress events which can be observed by the UI classes
     Public Class StatusDialogController
         Public Event Processing As StatusDialog.ProcessingHandler

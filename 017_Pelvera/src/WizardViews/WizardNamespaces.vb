@@ -1,12 +1,12 @@
 Imports Pelvera.Windows.Application.UI
 
 ' The same wizard page base and button interfaces under the other namespaces the pages name
-' (WizardFramework, Wizard, WizardCore): each is the usynL type.
+' (WizardFramework, Wizard, WizardCore): each is the WizardViews type.
 
 Namespace WizardFramework
 
 Public Class WizardPageBase
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     Public Sub New()
         MyBase.New()
@@ -31,7 +31,7 @@ End Namespace
 Namespace Wizard
 
 Public Class WizardPageBase
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     Public Sub New()
         MyBase.New()
@@ -58,7 +58,7 @@ End Namespace
 Namespace WizardCore
 
 Public Class WizardPageBase
-    Inherits usynL.WizardPageBase
+    Inherits WizardViews.WizardPageBase
 
     Public Sub New()
         MyBase.New()

@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' The navigator base's page list, built pages, shown page and deactivation switch under the names the list exporter's

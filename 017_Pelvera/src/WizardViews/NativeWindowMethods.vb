@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Namespace usynL
+Namespace WizardViews
 Public Module NativeWindowMethods
     ''' <summary>
     ''' A window handle suspends that window's redrawing; IntPtr.Zero releases the lock.

@@ -1,9 +1,9 @@
-' The one BackgroundTask and ProgressEventArgs (usynL.BackgroundTask.vb) under the further names the export wizard
+' The one BackgroundTask and ProgressEventArgs (WizardViews.BackgroundTask.vb) under the further names the export wizard
 ' pages of part 039 (App\Export\Ui, ReferenceSelection, App\Levels) and part 015's export-items page call: their own
 ' written copies (039 WizardFramework.BackgroundTask/ProgressEventArgs, 015 WizardFramework.ProgressEventArgs) are gone.
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class BackgroundTask
 

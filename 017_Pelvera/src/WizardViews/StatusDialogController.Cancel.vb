@@ -1,7 +1,7 @@
 ' The status dialog's Cancel only set a flag that worker code polls (CancelRequested). Part 039's progress reporters
 ' (MetadataViewer's metadata, browser and task activity screens) also react when the user clicks it: the dialog and its
 ' controller hand the click on as an event.
-Namespace usynL
+Namespace WizardViews
 
     Partial Public Class StatusDialog
         Public Event CancelClicked As EventHandler

@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
     Partial Public Class StatusDialog
         ''' <summary>
         ''' Joins the dialog name and a control name into a resource key (string-table

@@ -1,6 +1,6 @@
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
     ''' <summary>
     ''' The other version's progress-window runner (Dialogs' account, connection, share and permission forms): 017's

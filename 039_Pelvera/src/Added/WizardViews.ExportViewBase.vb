@@ -1,9 +1,9 @@
 ' The navigator base of the publish wizard (TaskWizards/TaskWizardForm) and its navigators (App\ExportTasks
 ' ExportTaskView, WebCopyTaskView, BulkWebTaskView), declared in no file; written from them. It is 017's NavigatorBase
-' (through usynL.FormViewNavigator) over the ExportWizard pages (usynL.WizardPageBase), under the names these callers use.
+' (through WizardViews.FormViewNavigator) over the ExportWizard pages (WizardViews.WizardPageBase), under the names these callers use.
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 
 Public MustInherit Class ExportViewBase
     Inherits FormViewNavigator

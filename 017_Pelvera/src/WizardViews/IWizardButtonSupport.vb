@@ -1,4 +1,4 @@
-Namespace usynL
+Namespace WizardViews
 ''' <summary>
 ''' Read-only button flags a page exposes to the navigator.
 ''' </summary>

@@ -1,6 +1,6 @@
 Imports Pelvera.Windows.Application.UI
 
-Namespace usynL
+Namespace WizardViews
 ''' <summary>
 ''' The rest of IWizardPage: a page also reports the wizard buttons it supports, as its callers
 ''' implement them (SupportsNext/Back/Finish/Cancel, ValidateOnBack).

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Namespace usynL
+Namespace WizardViews
 
 ''' <summary>
 ''' The banner setters under the names that part 039's export wizard pages use.

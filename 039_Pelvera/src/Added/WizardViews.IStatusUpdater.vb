@@ -1,8 +1,8 @@
-' The progress reporter under the vocabulary of the export template wizard pages (usynL.IStatusUpdater, a class
-' they create with New), declared nowhere: usynL.ProgressReporter (017's status dialog controller) with the names
+' The progress reporter under the vocabulary of the export template wizard pages (WizardViews.IStatusUpdater, a class
+' they create with New), declared nowhere: WizardViews.ProgressReporter (017's status dialog controller) with the names
 ' these pages call. A run (Run/Start/StartProgress/ShowMessageAtStartup/SetEvent) opens the status dialog and raises
 ' the page's event on the worker with the name and argument the page passed.
-Namespace usynL
+Namespace WizardViews
 
     Public Class IStatusUpdater
         Inherits ProgressReporter
