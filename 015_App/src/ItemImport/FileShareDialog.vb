@@ -88,12 +88,12 @@ Public Class FileShareDialog
             End If
 
             Dim strErrorMessage As [String] = String.Empty
-            Dim success As Boolean = WwqmCZ.CredentialStore.ValidateLocation(tbFileShareName.Text, ProfileNameComboBox.Text, tbPassword.Text, strErrorMessage, False)
+            Dim success As Boolean = CredentialStorage.CredentialStore.ValidateLocation(tbFileShareName.Text, ProfileNameComboBox.Text, tbPassword.Text, strErrorMessage, False)
             If Not success Then
                 MessageBox.Show(strErrorMessage, "Information", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             ElseIf success Then
-                WwqmCZ.CredentialStore.LogRemoved(tbFileShareName.Text)
+                CredentialStorage.CredentialStore.LogRemoved(tbFileShareName.Text)
             End If
 
         Catch ex As Exception

@@ -1,8 +1,8 @@
-' The check of a file share with a stored profile (WwqmCZ.CredentialStore), written from its caller
+' The check of a file share with a stored profile (CredentialStorage.CredentialStore), written from its caller
 ' (ItemImport.FileShareDialog): the share must be a folder that can be reached and listed.
 Imports System.IO
 
-Namespace WwqmCZ
+Namespace CredentialStorage
 
     Friend NotInheritable Class CredentialStore
 
