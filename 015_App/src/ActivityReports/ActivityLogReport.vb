@@ -64,8 +64,8 @@ Namespace ActivityReports
         Private catalogSuccessButton As System.Windows.Forms.ToolStripButton
         Private catalogIgnoredButton As System.Windows.Forms.ToolStripButton
 
-        Dim reportPage As __na3baa5369d1786105fedee4c.h8O9gZ
-        Dim finishPage As __na3baa5369d1786105fedee4c.h8O9gZ
+        Dim reportPage As __na3baa5369d1786105fedee4c.BrowserPage
+        Dim finishPage As __na3baa5369d1786105fedee4c.BrowserPage
 
         Public Sub New(ByVal newTaskName As String, ByVal newTaskType As String, ByVal logPath As String)
             TaskName = newTaskName
@@ -169,12 +169,12 @@ Namespace ActivityReports
             catalogIgnoredButton = catalogPage.IgnoredControl
             AddHandler catalogIgnoredButton.CheckedChanged, New System.EventHandler(AddressOf Me.StartGridExport)
 
-            reportPage = New __na3baa5369d1786105fedee4c.h8O9gZ(ReportStrings.cup())
+            reportPage = New __na3baa5369d1786105fedee4c.BrowserPage(ReportStrings.cup())
             reportPage.Description = ReportStrings.dfq()
             ' Every navigation in the report browser raises this handler before it happens.
             AddHandler CType(reportPage.ContentView, System.Windows.Forms.WebBrowser).Navigating, New System.Windows.Forms.WebBrowserNavigatingEventHandler(AddressOf Me.ReportBrowser_Navigating)
 
-            finishPage = New __na3baa5369d1786105fedee4c.h8O9gZ(ReportStrings.cun())
+            finishPage = New __na3baa5369d1786105fedee4c.BrowserPage(ReportStrings.cun())
             ' The finish page has no description text.
             finishPage.Description = ""
 

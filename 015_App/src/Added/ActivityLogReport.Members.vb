@@ -38,7 +38,7 @@ Namespace ActivityReports
         End Property
 
         ''' <summary>The report's browser page.</summary>
-        Private ReadOnly Property HostView As __na3baa5369d1786105fedee4c.h8O9gZ
+        Private ReadOnly Property HostView As __na3baa5369d1786105fedee4c.BrowserPage
             Get
                 Return reportPage
             End Get

@@ -189,7 +189,7 @@ Namespace __na3baa5369d1786105fedee4c
     End Class
 
     ''' <summary>A browser page.</summary>
-    Public Class h8O9gZ
+    Public Class BrowserPage
         Inherits __neca58f4f5e79f521473f012b
 
         Private ReadOnly browser As New WebBrowser() With {.Dock = DockStyle.Fill}
