@@ -2,7 +2,7 @@ Imports Pelvera.Windows.Application.Logging
 
 Namespace Logging
     ''' <summary>
-    ''' The application's shared error log writer under the names its callers use; both are
+    ''' The application's shared error log writer under the name its callers use:
     ''' ErrorLog.ActiveErrorLogWriter.
     ''' </summary>
     Public NotInheritable Class AppLogger
@@ -13,12 +13,6 @@ Namespace Logging
         Public Shared ReadOnly Property Instance() As IErrorLogWriter
             Get
                 Return ErrorLog.ActiveErrorLogWriter
-            End Get
-        End Property
-
-        Public Shared ReadOnly Property jyKMkZ() As IErrorLogWriter
-            Get
-                Return Instance
             End Get
         End Property
     End Class

@@ -33,7 +33,7 @@ Namespace WizardViews
         Public Sub New()
             InitializeComponent()
             ' When the language code is 1041 the ja_JP resource set is used, and en_US otherwise.
-            If Logging.AppLogger.jyKMkZ.ProductLanguageCode = 1041 Then
+            If Logging.AppLogger.Instance.ProductLanguageCode = 1041 Then
                 data = New ResourceManager("ApplicationDialogs.ja_JP", System.Reflection.Assembly.GetExecutingAssembly())
             Else
                 data = New ResourceManager("ApplicationDialogs.en_US", System.Reflection.Assembly.GetExecutingAssembly())
@@ -114,12 +114,12 @@ Namespace WizardViews
                 RaiseEvent Processing(Me, New ProcessingEventArgs(currentKey, param))
             Catch tEx As ThreadAbortException
                 _doneMov = True
-                If (Logging.AppLogger.jyKMkZ IsNot Nothing) Then
-                    Logging.AppLogger.jyKMkZ.WriteToLog("StatusDialog", "Text value updated in Status Dialog: {0} {1}", New Object() {currentKey, tEx.Message})
+                If (Logging.AppLogger.Instance IsNot Nothing) Then
+                    Logging.AppLogger.Instance.WriteToLog("StatusDialog", "Text value updated in Status Dialog: {0} {1}", New Object() {currentKey, tEx.Message})
                 End If
             Catch ex As Exception
-                If (Logging.AppLogger.jyKMkZ IsNot Nothing) Then
-                    Logging.AppLogger.jyKMkZ.WriteToLog("StatusDialog", "Exception: Text value updated in Status Dialog: {0} {1}", New Object() {currentKey, ex.Message})
+                If (Logging.AppLogger.Instance IsNot Nothing) Then
+                    Logging.AppLogger.Instance.WriteToLog("StatusDialog", "Exception: Text value updated in Status Dialog: {0} {1}", New Object() {currentKey, ex.Message})
                 End If
             Finally
                 ' _doneMov is true only after a ThreadAbortException, and in that case the dialog
