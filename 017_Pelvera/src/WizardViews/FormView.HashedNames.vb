@@ -4,8 +4,7 @@ Namespace WizardViews
 
 ''' <summary>
 ''' The page helpers under the (hashed) names that part 039's export wizard pages and part 022's schedule task pages call:
-''' the banner title and description, the error shown beside a control (FormView.ShowErrorMessage) and clearing
-''' it (FormView.ClearError).
+''' the banner title and description, and the error shown beside a control (FormView.ShowErrorMessage).
 ''' </summary>
 Partial Public Class FormView
 
@@ -19,10 +18,6 @@ Partial Public Class FormView
 
     Protected Sub __n74a2824bde629e3a1bc280b5(ByVal targetControl As Control, ByVal message As String, Optional ByVal caption As String = "", Optional ByVal buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.Exclamation)
         ShowErrorMessage(targetControl, message, caption, buttons, icon)
-    End Sub
-
-    Protected Sub or5bxZ()
-        ClearError()
     End Sub
 
 End Class

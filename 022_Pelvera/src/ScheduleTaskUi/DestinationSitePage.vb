@@ -271,7 +271,7 @@ Public Class DestinationSitePage
     Private Function ConnectToSite() As Boolean
         Dim connected As Boolean
         Try
-            Me.or5bxZ()
+            Me.ClearError()
             ' A blank or whitespace address stops here with a message, before any setting is
             ' changed.
             If Trim(Me.UrlTextBox.Text) = "" Then
@@ -324,7 +324,7 @@ Public Class DestinationSitePage
             ' True only when the Tag was set from the site URL above.
             connected = (Me.UrlTextBox.Tag <> "")
             If connected Then
-                Me.or5bxZ()
+                Me.ClearError()
             End If
             Me.isConnected = connected
             Return connected

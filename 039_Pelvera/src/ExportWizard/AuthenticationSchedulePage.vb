@@ -1083,7 +1083,7 @@ Namespace ExportWizard
 
         Private Sub ProfileSettingChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
             Me.IsDirty = True
-            or5bxZ()
+            ClearError()
         End Sub
 
         Private Sub LoadCredentialProfiles()
@@ -1126,7 +1126,7 @@ Namespace ExportWizard
 
         Private Sub AccountSettingChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
             Me.IsDirty = True
-            or5bxZ()
+            ClearError()
         End Sub
 
         Private Sub ManageProfiles_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MixedAccountButton.Click, DestinationAccountButton.Click, SourceAccountButton.Click
@@ -1134,7 +1134,7 @@ Namespace ExportWizard
             profileManager.ShowDialog(Me)
             ' Reloading resets each combo to its first profile, not to the profile chosen before.
             LoadCredentialProfiles()
-            or5bxZ()
+            ClearError()
             Me.IsDirty = True
         End Sub
 

@@ -278,15 +278,15 @@ Partial Friend Class CredentialsPage
         Return True
     End Function
     Private Sub SourcePasswordBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourcePasswordBox.TextChanged
-        Me.or5bxZ()
+        Me.ClearError()
         Me.IsDirty = True
     End Sub
     Private Sub DestinationPasswordBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationPasswordBox.TextChanged
-        Me.or5bxZ()
+        Me.ClearError()
         Me.IsDirty = True
     End Sub
     Private Sub SourceUserCombo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SourceUserCombo.KeyPress
-        Me.or5bxZ()
+        Me.ClearError()
         ' Typing a name drops the shown password, so the new name is never saved with the previous
         ' entry's password or duv.
         Me.SourcePasswordBox.Text = ""
@@ -300,16 +300,16 @@ Partial Friend Class CredentialsPage
             Me.SourcePasswordBox.Text = Strings2.duv()
             Me.SourcePasswordBox.Tag = Strings2.duw()
         End If
-        Me.or5bxZ()
+        Me.ClearError()
         Me.IsDirty = True
     End Sub
     Private Sub SourceUserCombo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceUserCombo.SelectionChangeCommitted
         Me.IsDirty = True
         Me.SourcePasswordBox.Text = ""
-        Me.or5bxZ()
+        Me.ClearError()
     End Sub
     Private Sub DestinationUserCombo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DestinationUserCombo.KeyPress
-        Me.or5bxZ()
+        Me.ClearError()
         Me.DestinationPasswordBox.Text = ""
         Me.IsDirty = True
     End Sub
@@ -319,13 +319,13 @@ Partial Friend Class CredentialsPage
             Me.DestinationPasswordBox.Text = Strings2.duv()
             Me.DestinationPasswordBox.Tag = Strings2.duw()
         End If
-        Me.or5bxZ()
+        Me.ClearError()
         Me.IsDirty = True
     End Sub
     Private Sub DestinationUserCombo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationUserCombo.SelectionChangeCommitted
         Me.IsDirty = True
         Me.DestinationPasswordBox.Text = ""
-        Me.or5bxZ()
+        Me.ClearError()
     End Sub
     ''' <summary>
     ''' Shared by both browse buttons. Both lists are reloaded whatever the dialog returns.

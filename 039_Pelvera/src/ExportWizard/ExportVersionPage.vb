@@ -204,13 +204,13 @@ Partial Public Class ExportVersionPage
     ''' </summary>
     Private Sub Radiobuttons_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SpecificRadio.CheckedChanged, AllVersionsRadio.CheckedChanged, LatestVersionRadio.CheckedChanged, CurrentVersionRadio.CheckedChanged
         IsDirty = True
-        or5bxZ()
+        ClearError()
         UpdateVersionOptionsPanel()
     End Sub
 
     Private Sub RadiobuttonsForRange_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListedRadio.CheckedChanged, NumberRadio.CheckedChanged, RangeRadio.CheckedChanged
         IsDirty = True
-        or5bxZ()
+        ClearError()
         UpdateRangePanels()
     End Sub
 
@@ -219,7 +219,7 @@ Partial Public Class ExportVersionPage
     ''' </summary>
     Private Sub Txtboxes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EndRangeTextBox.TextChanged, StartRangeTextBox.TextChanged, ListedNumberTextBox.TextChanged, NumberTextBox.TextChanged
         IsDirty = True
-        or5bxZ()
+        ClearError()
         UpdateRangePanels()
     End Sub
 

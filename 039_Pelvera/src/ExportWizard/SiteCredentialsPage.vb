@@ -231,7 +231,7 @@ Friend Class SiteCredentialsPage
     Private Sub SourceUserComboBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SourceUserComboBox.KeyPress
         ' Any keystroke in the name clears the password, so the placeholder of a stored account is
         ' not saved under a different name.
-        or5bxZ()
+        ClearError()
         SourcePasswordBox.Text = ""
         IsDirty = True
     End Sub
@@ -244,18 +244,18 @@ Friend Class SiteCredentialsPage
             SourcePasswordBox.Text = Strings2.duv()
             SourcePasswordBox.Tag = Strings2.duw()
         End If
-        or5bxZ()
+        ClearError()
         IsDirty = True
     End Sub
 
     Private Sub SourceUserComboBox_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceUserComboBox.SelectionChangeCommitted
         IsDirty = True
         SourcePasswordBox.Text = ""
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub DestinationUserComboBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DestinationUserComboBox.KeyPress
-        or5bxZ()
+        ClearError()
         DestinationPasswordBox.Text = ""
         IsDirty = True
     End Sub
@@ -266,14 +266,14 @@ Friend Class SiteCredentialsPage
             DestinationPasswordBox.Text = Strings2.duv()
             DestinationPasswordBox.Tag = Strings2.duw()
         End If
-        or5bxZ()
+        ClearError()
         IsDirty = True
     End Sub
 
     Private Sub DestinationUserComboBox_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationUserComboBox.SelectionChangeCommitted
         IsDirty = True
         DestinationPasswordBox.Text = ""
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub SourceHelpPictureBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceHelpPictureBox.Click

@@ -78,7 +78,7 @@ Partial Public Class LookupPage
     Private Sub OnFilePathChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Same steps as FilePathBox_TextChanged.
         SheetSelectPanel.Enabled = False
-        or5bxZ()
+        ClearError()
         IsDirty = True
         If Trim(FilePathBox.Text) = "" Then
             Exit Sub
@@ -96,12 +96,12 @@ Partial Public Class LookupPage
         If SheetBox.Enabled Then
             AddSheetButton.Enabled = True
             SheetBox.SelectedIndex = 0
-            or5bxZ()
+            ClearError()
         End If
     End Sub
     Private Sub OnReferenceChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         IsDirty = True
-        or5bxZ()
+        ClearError()
         If suppressEvents = False Then
             Try
                 ClearButton.Enabled = True
@@ -124,7 +124,7 @@ Partial Public Class LookupPage
             ' Reset the directory. - To avoid ExcelReader Error.
             Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
             IsDirty = True
-            or5bxZ()
+            ClearError()
             Me.Refresh()
             FilePathBox.Text = FileDialog.FileName
             ClearButton.Enabled = True
@@ -546,7 +546,7 @@ Partial Public Class LookupPage
         SourceContentPanel.Enabled = False
         StatusLabel.Text = ""
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub TaskRunner_DoWork(ByVal sender As Object, ByVal e As WizardViews.TaskEventArgs) Handles taskRunner.DoWork
@@ -685,17 +685,17 @@ Partial Public Class LookupPage
 
     Private Sub OnColumnTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub ActionColumnBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ActionColumnBox.SelectedIndexChanged
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub ReferenceColumnBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReferenceColumnBox.SelectedIndexChanged
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub OnFillInSettings(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -703,7 +703,7 @@ Partial Public Class LookupPage
             If settingsDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 taskSettings.Metadata.AllowFillInSettings = settingsDialog.drn
                 IsDirty = True
-                or5bxZ()
+                ClearError()
             End If
         End Using
     End Sub
@@ -722,7 +722,7 @@ Partial Public Class LookupPage
             ' Reset the directory. - To avoid ExcelReader Error.
             Environment.CurrentDirectory = AppHost.CredentialNameHelper.G0OCGZ()
             IsDirty = True
-            or5bxZ()
+            ClearError()
             Me.Refresh()
             FilePathBox.Text = FileDialog.FileName
             ClearButton.Enabled = True
@@ -744,7 +744,7 @@ Partial Public Class LookupPage
 
     Private Sub FilePathBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FilePathBox.TextChanged
         SheetSelectPanel.Enabled = False
-        or5bxZ()
+        ClearError()
         IsDirty = True
         If Trim(FilePathBox.Text) = "" Then
             Exit Sub
@@ -765,7 +765,7 @@ Partial Public Class LookupPage
             AddSheetButton.Enabled = True
             ' The first sheet is selected by default; Load may replace it with the saved sheet.
             SheetBox.SelectedIndex = 0
-            or5bxZ()
+            ClearError()
         End If
     End Sub
 

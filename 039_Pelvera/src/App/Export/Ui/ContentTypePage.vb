@@ -213,7 +213,7 @@ Friend Class ContentTypePage
     Private Sub ModeCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FolderModeCombo.SelectedIndexChanged, FileModeCombo.SelectedIndexChanged, FileNameCombo.SelectedIndexChanged, FolderNameCombo.SelectedIndexChanged
         UpdateValueControls()
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
     Private Sub SpecificRadio_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FileSpecificRadio.CheckedChanged, FolderSpecificRadio.CheckedChanged, FileAnyRadio.CheckedChanged, FolderAnyRadio.CheckedChanged
         ' When Enabled actually changes, the mode combo raises EnabledChanged, which enables or
@@ -222,7 +222,7 @@ Friend Class ContentTypePage
         Me.FolderModeCombo.Enabled = Me.FolderSpecificRadio.Checked
         Me.FileModeCombo.Enabled = Me.FileSpecificRadio.Checked
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
     Private Sub ModeCombo_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FolderModeCombo.EnabledChanged, FileModeCombo.EnabledChanged
         ' The value panel is used for every mode except UseExistingContentType, and it is enabled
@@ -234,11 +234,11 @@ Friend Class ContentTypePage
         Me.FileValuePanel.Enabled = Me.FileModeCombo.Enabled And fileValueUsed
         Me.FileValueLabel.Enabled = Me.FileModeCombo.Enabled And fileValueUsed
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
     Private Sub EditFoldercontentType_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FileNameTextBox.TextChanged, FolderNameTextBox.TextChanged
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
     ''' <summary>
     ''' UseExistingContentType only disables the value controls and leaves whichever of the combo or

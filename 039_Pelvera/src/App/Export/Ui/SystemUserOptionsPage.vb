@@ -525,7 +525,7 @@ Friend Class SystemUserOptionsPage
         Handles ImportFolderCreatedByCheck.CheckedChanged, ImportFolderModifiedByCheck.CheckedChanged, ImportFileCreatedByCheck.CheckedChanged, ImportFileModifiedByCheck.CheckedChanged
         UpdateComboStates()
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub FolderCreatedByCombo_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) _
@@ -537,7 +537,7 @@ Friend Class SystemUserOptionsPage
         FolderCreatedByPanel.Enabled = enabled
 
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub FileCreatedByCombo_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) _
@@ -547,14 +547,14 @@ Friend Class SystemUserOptionsPage
         FileCreatedByPanel.Enabled = enabled
 
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub CreatedByCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) _
         Handles FolderCreatedByCombo.SelectedIndexChanged, FileCreatedByCombo.SelectedIndexChanged
         UpdateCreatedByControls()
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub FolderModifiedByCombo_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) _
@@ -564,7 +564,7 @@ Friend Class SystemUserOptionsPage
         FolderModifiedByPanel.Enabled = enabled
 
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub FileModifiedByCombo_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) _
@@ -574,20 +574,20 @@ Friend Class SystemUserOptionsPage
         FileModifiedByPanel.Enabled = enabled
 
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub ModifiedByCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) _
         Handles FolderModifiedByCombo.SelectedIndexChanged, FileModifiedByCombo.SelectedIndexChanged
         UpdateModifiedByControls()
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub UserTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) _
         Handles FolderCreatedByTextBox.TextChanged, FolderModifiedByTextBox.TextChanged, FileCreatedByTextBox.TextChanged, FileModifiedByTextBox.TextChanged
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     ''' <summary>
@@ -597,13 +597,13 @@ Friend Class SystemUserOptionsPage
     Private Sub FailSafeActionCombo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) _
       Handles FailSafeActionCombo.SelectionChangeCommitted
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     Private Sub UserCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) _
         Handles FolderCreatedByUserCombo.SelectedIndexChanged, FolderModifiedByUserCombo.SelectedIndexChanged, FileCreatedByUserCombo.SelectedIndexChanged, FileModifiedByUserCombo.SelectedIndexChanged
         IsDirty = True
-        or5bxZ()
+        ClearError()
     End Sub
 
     ''' <summary>
