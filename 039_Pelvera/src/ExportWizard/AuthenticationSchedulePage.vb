@@ -88,7 +88,7 @@ Namespace ExportWizard
                 End If
                 LoadSchedule()
                 ' Check schduled task existed in the scheduled task list
-                If Not Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.RQ2tB(Me.currentTask.ScheduleSettings.ScheduleTaskName, True) Then
+                If Not Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsTaskExists(Me.currentTask.ScheduleSettings.ScheduleTaskName, True) Then
                     If Me.currentTask.ScheduleSettings.EnableSchedule Then
                         Me.IsDirty = True
                         Me.currentTask.ScheduleSettings.HasPasswordChanged = True
@@ -152,8 +152,8 @@ Namespace ExportWizard
             If Me.ScheduledRunRadio.Checked Then
                 ' The two calls differ only in their flag. An existing task gets a message without
                 ' refocusing, because its name cannot be edited.
-                If Not Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.RQ2tB(Me.TaskNameTextBox.Text.Trim, True) Then
-                    If Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.RQ2tB(Me.TaskNameTextBox.Text.Trim, False) Then
+                If Not Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsTaskExists(Me.TaskNameTextBox.Text.Trim, True) Then
+                    If Pelvera.Windows.Application.Schedule.ScheduleTaskSettings.IsTaskExists(Me.TaskNameTextBox.Text.Trim, False) Then
                         If Me.TaskNameTextBox.ReadOnly Then
                             MessageBox.Show(String.Concat(Strings2.ftg(), Me.TaskNameTextBox.Text.Trim, Strings2.fth()), msgCaption, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Warning)
