@@ -64,7 +64,7 @@ Public Class WindowDialogsTests
     End Sub
 
     ''' <summary>
-    ''' The run strips' refresh items (issue 41): the task manager's history Refresh reloads the selected task's runs from
+    ''' The run strips' refresh items: the task manager's history Refresh reloads the selected task's runs from
     ''' the history store, the launcher's "Refresh List" (RefreshItemList) reloads the tasks and empties the run grid; a run
     ''' row that no store holds goes in both.
     ''' </summary>
@@ -88,7 +88,7 @@ Public Class WindowDialogsTests
         End Using
     End Sub
 
-    ''' <summary>Issue 44: selecting a run reads its user from the grid's SourceUserColumn and its log path from the row,
+    ''' <summary>Selecting a run reads its user from the grid's SourceUserColumn and its log path from the row,
     ''' the path Open Log Folder starts.</summary>
     <Fact>
     Public Sub SelectingARunReadsItsUserAndLogPath()

@@ -3,7 +3,7 @@ Imports System.Reflection
 ' The windows of this assembly's tests share one display and one GDI+: they run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Job 4 of the importer UI (issue 17) through 006's windows: viewing a run opens 027's activity-log dialog with
+' Job 4 of the importer UI through 006's windows: viewing a run opens 027's activity-log dialog with
 ' 027's viewers - the task manager (Tasks.MainForm) with MappingWizard.ActivityLogExporter, whose summary page reads
 ' the run's activity log; the run history window (ActivityLogViewer.ActivityLogViewerForm) with
 ' ActivityExport.ActivityLogView, whose first page reports the run's task history.

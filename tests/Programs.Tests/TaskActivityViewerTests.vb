@@ -11,7 +11,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.Windows.Application.Logging
 
 ''' <summary>
-''' Job 4 of the importer UI (issue 17): a run's results. Part 010's runner imports a folder into a library on the
+''' Job 4 of the importer UI: a run's results. Part 010's runner imports a folder into a library on the
 ''' SharePoint stand-in and leaves its statistics and activity logs; 027's results viewer
 ''' (Pelvera.Dockit.UIManagement.TaskActivityViewer) shows them in the window that hosts the results viewers
 ''' (022's CredentialDialogs.TaskActivityForm, in which the list updater's start shows its own viewer for a run;
