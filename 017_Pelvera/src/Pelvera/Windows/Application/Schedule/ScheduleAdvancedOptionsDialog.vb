@@ -22,7 +22,7 @@ Public Class ScheduleAdvancedOptionsDialog
 
 
         ' Add any initialization after the InitializeComponent() call.
-        If Logging.ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+        If Logging.ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = LanguageID.JAPANESE Then
             ' Language code 1041 selects the Japanese resources, and any other code selects
             ' English.
             m_resourceManger = New Resources.ResourceManager(My.Resources.ScheduleAdvancedOptionsDialog_ja_JA, System.Reflection.Assembly.GetExecutingAssembly())

@@ -160,7 +160,7 @@ Public Class ScheduleMonthOptionsDialog
 
     Private Sub ScheduleMonthOptionsDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any code other than 1041 uses the English resources.
-        If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+        If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = LanguageID.JAPANESE Then
             m_resourceManger = New ResourceManager(My.Messages.ResourceFileName_JP, System.Reflection.Assembly.GetExecutingAssembly())
         Else
             m_resourceManger = New ResourceManager(My.Messages.ResourceFileName_EN, System.Reflection.Assembly.GetExecutingAssembly())

@@ -510,7 +510,7 @@ Partial Public Class ScheduleTaskSettings : Implements IScheduleTaskSettings, IS
         Catch ex As Exception
             Dim errorResourceManager As System.Resources.ResourceManager
             ' 1041 is the Windows language ID for Japanese and selects the Japanese resource set.
-            If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = 1041 Then
+            If ErrorLog.ActiveErrorLogWriter.ProductLanguageCode = LanguageID.JAPANESE Then
                 errorResourceManager = New System.Resources.ResourceManager(My.msgs.JapaneseResourceBaseName, System.Reflection.Assembly.GetExecutingAssembly)
             Else
                 errorResourceManager = New System.Resources.ResourceManager(My.msgs.ResourceBaseName, System.Reflection.Assembly.GetExecutingAssembly)
