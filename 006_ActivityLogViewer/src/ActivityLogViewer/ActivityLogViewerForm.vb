@@ -316,7 +316,7 @@ Partial Public Class ActivityLogViewerForm
             Case Resources2.ald()
                 'Remove the task activity log and history log file(s)
                 'of the selected rows in the grid.
-                qfRHyZ()
+                RemoveSelectedRuns()
             Case Resources2.akx()
                 'Clear the history log.
                 DeleteAllHistory()
@@ -594,10 +594,10 @@ Partial Public Class ActivityLogViewerForm
                 statusUpdater.StartProcess(Me, Resources2.ala(), Nothing)
 
             Case Resources2.abs()
-                tv3cqZ()
+                ViewSelectedRunLog()
 
             Case Resources2.acv()
-                ly()
+                ViewSelectedRunHistory()
 
             Case Resources2.aar()
                 If DeleteButton.Enabled = True Then
@@ -621,7 +621,7 @@ Partial Public Class ActivityLogViewerForm
                         If LogGrid.SelectedRows.Count > 1 Then
                             statusUpdater.StartProcess(Me, Resources2.ald(), Nothing)
                         Else
-                            lx()
+                            RemoveCurrentRun()
                         End If
                         If Not LogGrid.CurrentRow Is Nothing Then
                             currentRowIndex = LogGrid.CurrentRow.Index

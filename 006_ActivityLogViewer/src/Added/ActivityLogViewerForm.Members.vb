@@ -106,7 +106,7 @@ Namespace ActivityLogViewer
         Private Delegate Sub RemoveRowCallback(ByVal row As DataGridViewRow)
 
         ''' <summary>Views the selected run's activity log.</summary>
-        Private Sub tv3cqZ()
+        Private Sub ViewSelectedRunLog()
             UpdateTaskInfo()
             UpdateRowDetails()
             If _activityLogPath <> "" Then
@@ -115,7 +115,7 @@ Namespace ActivityLogViewer
         End Sub
 
         ''' <summary>Views the selected run's history.</summary>
-        Private Sub ly()
+        Private Sub ViewSelectedRunHistory()
             UpdateTaskInfo()
             UpdateRowDetails()
             If _activityLogPath <> "" Then
@@ -124,12 +124,12 @@ Namespace ActivityLogViewer
         End Sub
 
         ''' <summary>Removes the selected run (one row).</summary>
-        Private Sub lx()
+        Private Sub RemoveCurrentRun()
             If LogGrid.CurrentRow IsNot Nothing Then RemoveRuns(New DataGridViewRow() {LogGrid.CurrentRow})
         End Sub
 
         ''' <summary>Removes the selected runs, started through the status updater.</summary>
-        Private Sub qfRHyZ()
+        Private Sub RemoveSelectedRuns()
             Dim rows As New List(Of DataGridViewRow)
             For Each row As DataGridViewRow In LogGrid.SelectedRows
                 rows.Add(row)
