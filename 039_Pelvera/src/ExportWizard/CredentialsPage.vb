@@ -2,7 +2,7 @@ Imports Pelvera.SharePoint.Remoting.RequestManagement
 Imports Pelvera.XPlica.Exporting.Model
 Namespace ExportWizard
 Partial Friend Class CredentialsPage
-    Implements usynL.__nd37c6febecba7c9bded4ecf5
+    Implements WizardViews.__nd37c6febecba7c9bded4ecf5
     Private siteSettings As TaskSettings
     Private sourceProvider As StsProvider = StsProvider.SharePoint
     Private destinationProvider As StsProvider = StsProvider.SharePoint
@@ -13,27 +13,27 @@ Partial Friend Class CredentialsPage
         Me.siteSettings = taskSettings
         Me.InitializeComponent()
     End Sub
-    Public ReadOnly Property SupportsBack() As Boolean Implements usynL.__nd37c6febecba7c9bded4ecf5.SupportsBack
+    Public ReadOnly Property SupportsBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsBack
         Get
             Return Not Navigator.PreviousViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsCancel() As Boolean Implements usynL.__nd37c6febecba7c9bded4ecf5.SupportsCancel
+    Public ReadOnly Property SupportsCancel() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsCancel
         Get
             Return True
         End Get
     End Property
-    Public ReadOnly Property SupportsFinish() As Boolean Implements usynL.__nd37c6febecba7c9bded4ecf5.SupportsFinish
+    Public ReadOnly Property SupportsFinish() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsFinish
         Get
             Return Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property SupportsNext() As Boolean Implements usynL.__nd37c6febecba7c9bded4ecf5.SupportsNext
+    Public ReadOnly Property SupportsNext() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.SupportsNext
         Get
             Return Not Navigator.NextViewName = String.Empty
         End Get
     End Property
-    Public ReadOnly Property ValidateOnBack() As Boolean Implements usynL.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
+    Public ReadOnly Property ValidateOnBack() As Boolean Implements WizardViews.__nd37c6febecba7c9bded4ecf5.ValidateOnBack
         Get
             Return False
         End Get
@@ -278,15 +278,15 @@ Partial Friend Class CredentialsPage
         Return True
     End Function
     Private Sub SourcePasswordBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourcePasswordBox.TextChanged
-        Me.or5bxZ()
+        Me.ClearError()
         Me.IsDirty = True
     End Sub
     Private Sub DestinationPasswordBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationPasswordBox.TextChanged
-        Me.or5bxZ()
+        Me.ClearError()
         Me.IsDirty = True
     End Sub
     Private Sub SourceUserCombo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles SourceUserCombo.KeyPress
-        Me.or5bxZ()
+        Me.ClearError()
         ' Typing a name drops the shown password, so the new name is never saved with the previous
         ' entry's password or duv.
         Me.SourcePasswordBox.Text = ""
@@ -300,16 +300,16 @@ Partial Friend Class CredentialsPage
             Me.SourcePasswordBox.Text = Strings2.duv()
             Me.SourcePasswordBox.Tag = Strings2.duw()
         End If
-        Me.or5bxZ()
+        Me.ClearError()
         Me.IsDirty = True
     End Sub
     Private Sub SourceUserCombo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceUserCombo.SelectionChangeCommitted
         Me.IsDirty = True
         Me.SourcePasswordBox.Text = ""
-        Me.or5bxZ()
+        Me.ClearError()
     End Sub
     Private Sub DestinationUserCombo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DestinationUserCombo.KeyPress
-        Me.or5bxZ()
+        Me.ClearError()
         Me.DestinationPasswordBox.Text = ""
         Me.IsDirty = True
     End Sub
@@ -319,13 +319,13 @@ Partial Friend Class CredentialsPage
             Me.DestinationPasswordBox.Text = Strings2.duv()
             Me.DestinationPasswordBox.Tag = Strings2.duw()
         End If
-        Me.or5bxZ()
+        Me.ClearError()
         Me.IsDirty = True
     End Sub
     Private Sub DestinationUserCombo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DestinationUserCombo.SelectionChangeCommitted
         Me.IsDirty = True
         Me.DestinationPasswordBox.Text = ""
-        Me.or5bxZ()
+        Me.ClearError()
     End Sub
     ''' <summary>
     ''' Shared by both browse buttons. Both lists are reloaded whatever the dialog returns.

@@ -1,7 +1,0 @@
-Namespace usynL
-Public Interface IDataExchangeView
-
-    Sub DoDataExchange(ByVal info As Boolean)
-
-End Interface
-End Namespace
