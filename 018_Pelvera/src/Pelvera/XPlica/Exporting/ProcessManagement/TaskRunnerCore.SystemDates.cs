@@ -21,7 +21,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Each half sets its own date field, error flag and error description, and a check failure
         /// in one half does not stop the other.
         /// </summary>
-        private void SetSystemDates(BitLocker targetFolder, BitLocker sourceFolder)
+        private void SetSystemDates(SPFolder targetFolder, SPFolder sourceFolder)
         {
             string serviceStatus = "";
             // This flag is shared by the created and modified halves and is only reset to true by
@@ -412,7 +412,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
         /// Resolves the discussion last-updated date for one source item. Its problems are added to
         /// the shared metadata error description instead of a dedicated field.
         /// </summary>
-        private void SetSystemLastUpdatedDate(BitLocker sourceFolder)
+        private void SetSystemLastUpdatedDate(SPFolder sourceFolder)
         {
             string serviceStatus = "";
             // This uses the same check arguments as the folder created date, while the overload
