@@ -575,7 +575,7 @@ namespace DocumentImport
 			ds = "";
 			du = Pelvera.Dockit.Importing.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 			dv = "";
-			itg8QZ = "";
+			approvalStatusError = "";
 			dw = string.Empty;
 			dy = new DomainContext();
 

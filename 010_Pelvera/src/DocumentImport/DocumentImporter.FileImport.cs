@@ -391,9 +391,9 @@ namespace DocumentImport
                         }
                         this.xmw2z += ResourceStrings.cne() + this.dq;
                     }
-                    if (this.itg8QZ != "")
+                    if (this.approvalStatusError != "")
                     {
-                        this.xmw2z = CombinePath(xmw2z, ResourceStrings.cow() + this.itg8QZ);
+                        this.xmw2z = CombinePath(xmw2z, ResourceStrings.cow() + this.approvalStatusError);
                     }
                     if (this.dr != "")
                     {
@@ -1017,9 +1017,9 @@ namespace DocumentImport
                             }
                             this.xmw2z += ResourceStrings.cne() + this.dq;
                         }
-                        if (this.itg8QZ != "")
+                        if (this.approvalStatusError != "")
                         {
-                            this.xmw2z = CombinePath(xmw2z, ResourceStrings.cow() + this.itg8QZ);
+                            this.xmw2z = CombinePath(xmw2z, ResourceStrings.cow() + this.approvalStatusError);
                         }
                         if (this.dr != "")
                         {

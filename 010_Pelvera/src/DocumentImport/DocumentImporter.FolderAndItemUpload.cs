@@ -427,9 +427,9 @@ namespace DocumentImport {
                         }
                         xmw2z = string.Concat(xmw2z, Resources.ResourceStrings.cne(), dq);
                     }
-                    if (itg8QZ != "")
+                    if (approvalStatusError != "")
                     {
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cow(), itg8QZ));
+                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cow(), approvalStatusError));
                     }
                     if (dr != "")
                     {

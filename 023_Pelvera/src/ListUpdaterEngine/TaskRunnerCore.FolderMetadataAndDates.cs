@@ -108,16 +108,16 @@ namespace ListUpdaterEngine
 				}
 				// Approval state is reset per item so a message or warning from the previous item
 				// cannot carry over.
-				itg8QZ = "";
+				approvalStatusError = "";
 				hn = false;
 				qsvqbZ = false;
 				if (ZLQ3L == b.y.Ћ())
 				{
-					itg8QZ = na(true, gr);
+					approvalStatusError = na(true, gr);
 				}
 				else if (hd != null)
 				{
-					itg8QZ = na(true, gr);
+					approvalStatusError = na(true, gr);
 					gn.Metadata.FolderContentApprovalStatus = hd.MetadataSettings.FolderContentApprovalStatus;
 					gn.Metadata.FolderContentApprovalStatusColumnName = hd.MetadataSettings.FolderContentApprovalStatusColumnName;
 					gn.Metadata.FolderApproverCommentsOption = hd.MetadataSettings.FolderApproverCommentsOption;
@@ -127,33 +127,33 @@ namespace ListUpdaterEngine
 				{
 					// A non-empty result from na means approval could not be set up; that text is
 					// reported as a warning and the status switch is skipped.
-					if (itg8QZ == "")
+					if (approvalStatusError == "")
 					{
 						switch (gn.Metadata.FolderContentApprovalStatus)
 						{
 						case MetadataContentApprovalStatusOptions.Pending:
-							itg8QZ = "";
+							approvalStatusError = "";
 							iu = SPContentApprovalStatusType.Pending;
 							iv = "";
 							break;
 						// When the status comes from a row column and there is no matching row,
-						// itg8QZ stays empty and iu keeps whatever value it already had.
+						// approvalStatusError stays empty and iu keeps whatever value it already had.
 						case MetadataContentApprovalStatusOptions.MatchingValues:
 							if (array != null && array.Length != 0)
 							{
 								if (ooBIY.Columns.Contains(gn.Metadata.FolderContentApprovalStatusColumnName))
 								{
-									itg8QZ = mv(array[0][gn.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
+									approvalStatusError = mv(array[0][gn.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
 								}
 								else
 								{
-									itg8QZ = b.y.aek() + gn.Metadata.FolderContentApprovalStatusColumnName + b.y.ael();
+									approvalStatusError = b.y.aek() + gn.Metadata.FolderContentApprovalStatusColumnName + b.y.ael();
 								}
 								iv = "";
 							}
 							break;
 						default:
-							itg8QZ = "";
+							approvalStatusError = "";
 							iu = gn.Metadata.FolderContentApprovalStatus;
 							iv = "";
 							break;
@@ -183,15 +183,15 @@ namespace ListUpdaterEngine
 						// same way; hn marks that a fallback was used, so the message is kept as
 						// plain status text rather than being reported as a warning. Without hd
 						// there is no alternate status, and the fallback branch is taken.
-						if (!string.IsNullOrEmpty(itg8QZ))
+						if (!string.IsNullOrEmpty(approvalStatusError))
 						{
 							if (hd != null && !string.Equals(hd.MetadataSettings.AlternateFolderContentApprovalStatus, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								itg8QZ = mv(hd.MetadataSettings.AlternateFolderContentApprovalStatus, true);
-								if (string.IsNullOrEmpty(itg8QZ))
+								approvalStatusError = mv(hd.MetadataSettings.AlternateFolderContentApprovalStatus, true);
+								if (string.IsNullOrEmpty(approvalStatusError))
 								{
 									hn = true;
-									itg8QZ = b.y.aeo() + hd.MetadataSettings.AlternateFolderContentApprovalStatus + b.y.agt();
+									approvalStatusError = b.y.aeo() + hd.MetadataSettings.AlternateFolderContentApprovalStatus + b.y.agt();
 								}
 							}
 							else
@@ -199,25 +199,25 @@ namespace ListUpdaterEngine
 								hn = true;
 								if (gr.__n1c5b1d8e326d96069b1abf1a())
 								{
-									itg8QZ = b.y.agu();
+									approvalStatusError = b.y.agu();
 								}
 								else
 								{
-									itg8QZ = b.y.agv();
+									approvalStatusError = b.y.agv();
 								}
 							}
 						}
 						// Only errors that have no fallback are turned into a warning and flagged
 						// through qsvqbZ.
-						if (!string.IsNullOrEmpty(itg8QZ) && !hn)
+						if (!string.IsNullOrEmpty(approvalStatusError) && !hn)
 						{
-							itg8QZ = lf(b.y.agw(), itg8QZ);
+							approvalStatusError = lf(b.y.agw(), approvalStatusError);
 							qsvqbZ = true;
 						}
 					}
 					else
 					{
-						itg8QZ = lf(b.y.agw(), itg8QZ);
+						approvalStatusError = lf(b.y.agw(), approvalStatusError);
 						qsvqbZ = true;
 					}
 				}
@@ -425,11 +425,11 @@ namespace ListUpdaterEngine
 					jw++;
 				}
 			}
-			// Each message is recorded with its flag (iq, itg8QZ, RHTEP, ir, C43qHZ, GC4gBZ)
+			// Each message is recorded with its flag (iq, approvalStatusError, RHTEP, ir, C43qHZ, GC4gBZ)
 			// before the item's outcome is decided, so it is reported even when the item is
 			// skipped.
 			GbUgKZ(iq, hj);
-			GbUgKZ(itg8QZ, qsvqbZ);
+			GbUgKZ(approvalStatusError, qsvqbZ);
 			GbUgKZ(RHTEP, hk);
 			GbUgKZ(ir, hl);
 			GbUgKZ(C43qHZ, rEG4R);

@@ -240,7 +240,7 @@ namespace ListUpdaterEngine
             ip = string.Empty;
             LzuhVZ = "";
             iq = "";
-            itg8QZ = "";
+            approvalStatusError = "";
             RHTEP = "";
             ir = "";
             C43qHZ = "";

@@ -416,7 +416,7 @@ namespace ListUpdaterEngine
 				this.eo = SPContentApprovalStatusType.Draft;
 			}
 			this.ep = "";
-			this.itg8QZ = "";
+			this.approvalStatusError = "";
 			this.fh = a.y.adh();
 		}
 
@@ -583,12 +583,12 @@ namespace ListUpdaterEngine
 				}
 				// Approval state is reset here so that each item's approval result starts from
 				// empty.
-				this.itg8QZ = "";
+				this.approvalStatusError = "";
 				this.dj = false;
 				this.qsvqbZ = false;
 				if (this.ZLQ3L == a.y.ώ())
 				{
-					this.itg8QZ = this.iy(true, this.gp);
+					this.approvalStatusError = this.iy(true, this.gp);
 				}
 				else if (this.cz != null)
 				{
@@ -596,17 +596,17 @@ namespace ListUpdaterEngine
 					this.gl.Metadata.FileContentApprovalStatusColumnName = this.cz.MetadataSettings.FileContentApprovalStatusColumnName;
 					this.gl.Metadata.FileApproverCommentsOption = this.cz.MetadataSettings.FileApproverCommentsOption;
 					this.gl.Metadata.FileContentApprovalStatusComment = this.cz.MetadataSettings.FileContentApprovalStatusComment;
-					this.itg8QZ = this.iy(true, this.gp);
+					this.approvalStatusError = this.iy(true, this.gp);
 				}
 				// Because && binds tighter than ||, this branch is taken when iy returned nothing,
-				// or when the list's version family is RealTime and cz is set. When itg8QZ is
+				// or when the list's version family is RealTime and cz is set. When approvalStatusError is
 				// empty on entry, cz may be null.
-				if (this.itg8QZ == "" || item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.RealTime && this.cz != null)
+				if (this.approvalStatusError == "" || item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.RealTime && this.cz != null)
 				{
 					switch (this.gl.Metadata.FileContentApprovalStatus)
 					{
 					case ContentApprovalStatusOptions.None:
-						this.itg8QZ = "";
+						this.approvalStatusError = "";
 						this.eo = SPContentApprovalStatusType.Pending;
 						this.ep = "";
 						break;
@@ -618,11 +618,11 @@ namespace ListUpdaterEngine
 								// The status is taken from the named column of the metadata row.
 								// If that column is missing, a message naming the column is built
 								// instead.
-								this.itg8QZ = this.it(rows[0][this.gl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+								this.approvalStatusError = this.it(rows[0][this.gl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
 							}
 							else
 							{
-								this.itg8QZ = string.Concat(new string[]
+								this.approvalStatusError = string.Concat(new string[]
 								{
 									a.y.yo(),
 									this.gl.Metadata.FileContentApprovalStatusColumnName,
@@ -633,7 +633,7 @@ namespace ListUpdaterEngine
 						}
 						break;
 					default:
-						this.itg8QZ = "";
+						this.approvalStatusError = "";
 						this.eo = this.gl.Metadata.FileContentApprovalStatus;
 						this.ep = "";
 						break;
@@ -661,19 +661,19 @@ namespace ListUpdaterEngine
 							break;
 						}
 					}
-					// A non-empty itg8QZ here means the requested status could not be used. An
+					// A non-empty approvalStatusError here means the requested status could not be used. An
 					// alternate status other than the aje value is tried next when cz is set; if no
 					// alternate is configured, a fixed message is chosen based on gp. In both cases
 					// dj marks the result as a final message.
-					if (!string.IsNullOrEmpty(this.itg8QZ) && this.cz != null)
+					if (!string.IsNullOrEmpty(this.approvalStatusError) && this.cz != null)
 					{
 						if (!string.Equals(this.cz.MetadataSettings.AlternateFileContentApprovalStatus, a.y.aje(), StringComparison.InvariantCultureIgnoreCase))
 						{
-							this.itg8QZ = this.it(this.cz.MetadataSettings.AlternateFileContentApprovalStatus, false);
-							if (string.IsNullOrEmpty(this.itg8QZ))
+							this.approvalStatusError = this.it(this.cz.MetadataSettings.AlternateFileContentApprovalStatus, false);
+							if (string.IsNullOrEmpty(this.approvalStatusError))
 							{
 								this.dj = true;
-								this.itg8QZ = string.Concat(new string[]
+								this.approvalStatusError = string.Concat(new string[]
 								{
 									a.y.ajn(),
 									this.cz.MetadataSettings.AlternateFileContentApprovalStatus,
@@ -686,18 +686,18 @@ namespace ListUpdaterEngine
 							this.dj = true;
 							if (this.gp.__n1c5b1d8e326d96069b1abf1a())
 							{
-								this.itg8QZ = a.y.anf();
+								this.approvalStatusError = a.y.anf();
 							}
 							else
 							{
-								this.itg8QZ = a.y.ang();
+								this.approvalStatusError = a.y.ang();
 							}
 						}
 					}
 					// A message that is not yet final is prefixed with alq, and qsvqbZ is set.
-					if (!string.IsNullOrEmpty(this.itg8QZ) && !this.dj)
+					if (!string.IsNullOrEmpty(this.approvalStatusError) && !this.dj)
 					{
-						this.itg8QZ = this.jv(a.y.alq(), this.itg8QZ);
+						this.approvalStatusError = this.jv(a.y.alq(), this.approvalStatusError);
 						this.qsvqbZ = true;
 					}
 					// The status and comment are written to the item only when the item's list
@@ -711,7 +711,7 @@ namespace ListUpdaterEngine
 				else
 				{
 					this.qsvqbZ = true;
-					this.itg8QZ = this.jv(a.y.alq(), this.itg8QZ);
+					this.approvalStatusError = this.jv(a.y.alq(), this.approvalStatusError);
 				}
 				bool hasFirstTypeColumn = false;
 				if (this.cz != null)

@@ -126,18 +126,18 @@ namespace ListUpdaterEngine
                 }
                 // Approval state is reset for each item so a message or flag from the previous
                 // folder cannot leak into this one.
-                this.itg8QZ = "";
+                this.approvalStatusError = "";
                 this.dj = false;
                 this.qsvqbZ = false;
                 if ((ZLQ3L == a.y.ώ()))
                 {
-                    this.itg8QZ = this.iy(true, this.gp);
+                    this.approvalStatusError = this.iy(true, this.gp);
                 }
                 else
                 {
                     if ((null != this.cz))
                     {
-                        this.itg8QZ = this.iy(true, this.gp);
+                        this.approvalStatusError = this.iy(true, this.gp);
                         this.gl.Metadata.FolderContentApprovalStatus = this.cz.MetadataSettings.FolderContentApprovalStatus;
                         this.gl.Metadata.FolderContentApprovalStatusColumnName = this.cz.MetadataSettings.FolderContentApprovalStatusColumnName;
                         this.gl.Metadata.FolderApproverCommentsOption = this.cz.MetadataSettings.FolderApproverCommentsOption;
@@ -148,16 +148,16 @@ namespace ListUpdaterEngine
                 {
                     // The approval status is worked out only when iy returned no message. A
                     // non-empty result from iy is treated as an error and prefixed below.
-                    if ((this.itg8QZ == ""))
+                    if ((this.approvalStatusError == ""))
                     {
                         switch (this.gl.Metadata.FolderContentApprovalStatus)
                         {
                             case Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.Pending:
-                                this.itg8QZ = "";
+                                this.approvalStatusError = "";
                                 this.eo = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
                                 this.ep = "";
                                 break;
-                            // When no row matched, itg8QZ, eo and ep all keep their earlier values
+                            // When no row matched, approvalStatusError, eo and ep all keep their earlier values
                             // for this option.
                             case Pelvera.DocKIT.Controls.ContentApprovalStatusOptions.FromColumn:
                                 if (((matchingRows != null) 
@@ -167,11 +167,11 @@ namespace ListUpdaterEngine
                                     // column instead of throwing on the row indexer.
                                     if (this.ooBIY.Columns.Contains(this.gl.Metadata.FolderContentApprovalStatusColumnName))
                                     {
-                                        this.itg8QZ = this.it(matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
+                                        this.approvalStatusError = this.it(matchingRows[0][this.gl.Metadata.FolderContentApprovalStatusColumnName].ToString(), true);
                                     }
                                     else
                                     {
-                                        this.itg8QZ = ((a.y.yo() 
+                                        this.approvalStatusError = ((a.y.yo() 
                                                     + (this.gl.Metadata.FolderContentApprovalStatusColumnName 
                                                     + a.y.yp())));
                                     }
@@ -179,7 +179,7 @@ namespace ListUpdaterEngine
                                 }
                                 break;
                             default:
-                                this.itg8QZ = "";
+                                this.approvalStatusError = "";
                                 this.eo = this.gl.Metadata.FolderContentApprovalStatus;
                                 this.ep = "";
                                 break;
@@ -211,16 +211,16 @@ namespace ListUpdaterEngine
                         // When the status could not be set, the alternate status from cz is tried.
                         // If that also fails, or no alternate is set, dj marks the message as a
                         // warning rather than an error.
-                        if ((false == string.IsNullOrEmpty(this.itg8QZ))) {
+                        if ((false == string.IsNullOrEmpty(this.approvalStatusError))) {
                             // Without cz there is no alternate status, and the warning branch is
                             // taken.
                             if ((this.cz != null) && (System.String.Equals(this.cz.MetadataSettings.AlternateFolderContentApprovalStatus, a.y.aje(), StringComparison.InvariantCultureIgnoreCase) != true))
                             {
-                                this.itg8QZ = this.it(this.cz.MetadataSettings.AlternateFolderContentApprovalStatus, true);
-                                if (string.IsNullOrEmpty(this.itg8QZ))
+                                this.approvalStatusError = this.it(this.cz.MetadataSettings.AlternateFolderContentApprovalStatus, true);
+                                if (string.IsNullOrEmpty(this.approvalStatusError))
                                 {
                                     this.dj = true;
-                                    this.itg8QZ = ((a.y.ajn() 
+                                    this.approvalStatusError = ((a.y.ajn() 
                                                     + (this.cz.MetadataSettings.AlternateFolderContentApprovalStatus + a.y.aln())));
                                 }
                             }
@@ -229,26 +229,26 @@ namespace ListUpdaterEngine
                                 this.dj = true;
                                 if (this.gp.__n1c5b1d8e326d96069b1abf1a())
                                 {
-                                    this.itg8QZ = a.y.alo();
+                                    this.approvalStatusError = a.y.alo();
                                 }
                                 else
                                 {
-                                    this.itg8QZ = a.y.alp();
+                                    this.approvalStatusError = a.y.alp();
                                 }
                             }
                         }
                         // Only messages not already classed as warnings get the error prefix and
                         // set qsvqbZ.
-                        if (((false == string.IsNullOrEmpty(this.itg8QZ)) 
+                        if (((false == string.IsNullOrEmpty(this.approvalStatusError)) 
                                     && (this.dj == false)))
                         {
-                            this.itg8QZ = jv(a.y.alq(), this.itg8QZ);
+                            this.approvalStatusError = jv(a.y.alq(), this.approvalStatusError);
                             this.qsvqbZ = true;
                         }
                     }
                     else
                     {
-                        this.itg8QZ = jv(a.y.alq(), this.itg8QZ);
+                        this.approvalStatusError = jv(a.y.alq(), this.approvalStatusError);
                         this.qsvqbZ = true;
                     }
                 }
@@ -494,7 +494,7 @@ namespace ListUpdaterEngine
             // Each message is passed with its error flag; the flag decides whether it is an error
             // or a warning.
             GbUgKZ(el, df);
-            GbUgKZ(itg8QZ, qsvqbZ);
+            GbUgKZ(approvalStatusError, qsvqbZ);
             GbUgKZ(RHTEP, dg);
             GbUgKZ(em, dh);
             GbUgKZ(C43qHZ, rEG4R);

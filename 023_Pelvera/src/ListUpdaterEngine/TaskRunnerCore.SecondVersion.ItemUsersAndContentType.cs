@@ -739,7 +739,7 @@ namespace ListUpdaterEngine
             this.go = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
             eo = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
             ep = "";
-            itg8QZ = "";
+            approvalStatusError = "";
         }
         /// <summary>
         /// Reads dates, paths and the two user names from a list item. The defaults set first

@@ -665,7 +665,7 @@ namespace ListUpdaterEngine
 				iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;
 			}
 			iv = "";
-			itg8QZ = "";
+			approvalStatusError = "";
 			jn = b.y.aiv();
 		}
 
@@ -846,12 +846,12 @@ namespace ListUpdaterEngine
 				}
 				// Approval state is cleared here so a value from the previous file cannot be taken
 				// as this file's result.
-				itg8QZ = "";
+				approvalStatusError = "";
 				hn = false;
 				qsvqbZ = false;
 				if (ZLQ3L == b.y.Ћ())
 				{
-					itg8QZ = na(true, gr);
+					approvalStatusError = na(true, gr);
 				}
 				else
 				{
@@ -861,18 +861,18 @@ namespace ListUpdaterEngine
 						gn.Metadata.FileContentApprovalStatusColumnName = hd.MetadataSettings.FileContentApprovalStatusColumnName;
 						gn.Metadata.FileApproverCommentsOption = hd.MetadataSettings.FileApproverCommentsOption;
 						gn.Metadata.FileContentApprovalStatusComment = hd.MetadataSettings.FileContentApprovalStatusComment;
-						itg8QZ = na(true, gr);
+						approvalStatusError = na(true, gr);
 					}
 				}
 
 				// The status is resolved here when na returned nothing. On SharePoint Online with
 				// a mapping it is always resolved here, even when na returned text.
-				if (itg8QZ == "" || (spFile.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
+				if (approvalStatusError == "" || (spFile.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SPOnline && hd != null))
 				{
 					switch (gn.Metadata.FileContentApprovalStatus)
 					{
 						case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.Draft:
-							itg8QZ = "";
+							approvalStatusError = "";
 							iu = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
 							iv = "";
 							break;
@@ -884,12 +884,12 @@ namespace ListUpdaterEngine
 							{
 								if ((ooBIY ?? rows[0].Table).Columns.Contains(gn.Metadata.FileContentApprovalStatusColumnName))
 								{
-									itg8QZ = mv(rows[0][gn.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+									approvalStatusError = mv(rows[0][gn.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
 								}
 								else
 								{
 									// A missing column produces a message instead of a status.
-									itg8QZ = b.y.aek() + gn.Metadata.FileContentApprovalStatusColumnName + b.y.ael();
+									approvalStatusError = b.y.aek() + gn.Metadata.FileContentApprovalStatusColumnName + b.y.ael();
 								}
 								iv = "";
 							}
@@ -897,7 +897,7 @@ namespace ListUpdaterEngine
 
 						case Pelvera.DocKIT.Controls.MetadataContentApprovalStatusOptions.AlternateOnly:
 						default:
-							itg8QZ = "";
+							approvalStatusError = "";
 							iu = gn.Metadata.FileContentApprovalStatus;
 							iv = "";
 							break;
@@ -932,17 +932,17 @@ namespace ListUpdaterEngine
 
 					// Non-empty text here means no usable status yet. The alternate status is
 					// tried next when hd is set, unless it equals adz.
-					if (string.IsNullOrEmpty(itg8QZ) == false && hd != null)
+					if (string.IsNullOrEmpty(approvalStatusError) == false && hd != null)
 					{
 						if (!string.Equals(hd.MetadataSettings.AlternateFileContentApprovalStatus, b.y.adz(), StringComparison.InvariantCultureIgnoreCase))
 						{
-							itg8QZ = mv(hd.MetadataSettings.AlternateFileContentApprovalStatus, false);
-							if (string.IsNullOrEmpty(itg8QZ))
+							approvalStatusError = mv(hd.MetadataSettings.AlternateFileContentApprovalStatus, false);
+							if (string.IsNullOrEmpty(approvalStatusError))
 							{
 								// hn marks the text as final, so it is not wrapped again with the
 								// agw prefix below.
 								hn = true;
-								itg8QZ = b.y.aeo() + hd.MetadataSettings.AlternateFileContentApprovalStatus + b.y.air();
+								approvalStatusError = b.y.aeo() + hd.MetadataSettings.AlternateFileContentApprovalStatus + b.y.air();
 							}
 						}
 						else
@@ -950,20 +950,20 @@ namespace ListUpdaterEngine
 							hn = true;
 							if (gr.__n1c5b1d8e326d96069b1abf1a())
 							{
-								itg8QZ = b.y.ais();
+								approvalStatusError = b.y.ais();
 							}
 							else
 							{
-								itg8QZ = b.y.ait();
+								approvalStatusError = b.y.ait();
 							}
 						}
 					}
 
 					// Only text that was not marked final by hn is wrapped with the agw prefix and
 					// flagged through qsvqbZ.
-					if (string.IsNullOrEmpty(itg8QZ) == false && hn == false)
+					if (string.IsNullOrEmpty(approvalStatusError) == false && hn == false)
 					{
-						itg8QZ = lf(b.y.agw(), itg8QZ);
+						approvalStatusError = lf(b.y.agw(), approvalStatusError);
 						qsvqbZ = true;
 					}
 
@@ -980,7 +980,7 @@ namespace ListUpdaterEngine
 				{
 					// When na's text is kept as it is, it is always wrapped and flagged.
 					qsvqbZ = true;
-					itg8QZ = lf(b.y.agw(), itg8QZ);
+					approvalStatusError = lf(b.y.agw(), approvalStatusError);
 				}
 
 				// Managed-metadata values are applied only when the mapping has at least one

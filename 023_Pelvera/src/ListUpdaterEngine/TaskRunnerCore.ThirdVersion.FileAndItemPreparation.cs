@@ -120,12 +120,12 @@ namespace ListUpdaterEngine
                 jq(file);
             }
 
-            // itg8QZ holds the approval-status error text. It is cleared first so that only errors
+            // approvalStatusError holds the approval-status error text. It is cleared first so that only errors
             // from this pass are reported later.
-            itg8QZ = "";
+            approvalStatusError = "";
             if (ZLQ3L == u.º())
             {
-                itg8QZ = jw(true);
+                approvalStatusError = jw(true);
             }
             else if (dv != null)
             {
@@ -133,17 +133,17 @@ namespace ListUpdaterEngine
                 fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
                 fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
                 fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
-                itg8QZ = jw(true);
+                approvalStatusError = jw(true);
             }
 
             // The status is resolved from settings only when jw found no error. Otherwise ff and
             // fg keep their earlier values.
-            if (itg8QZ == "")
+            if (approvalStatusError == "")
             {
                 switch (fl.Metadata.FileContentApprovalStatus)
                 {
                     case ContentApprovalStatusOptions.Default:
-                        itg8QZ = "";
+                        approvalStatusError = "";
                         ff = SPContentApprovalStatusType.Pending;
                         fg = "";
                         break;
@@ -155,17 +155,17 @@ namespace ListUpdaterEngine
                             // column name can therefore end up in the message.
                             if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
                             {
-                                itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                                approvalStatusError = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
                             else
                             {
-                                itg8QZ = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                                approvalStatusError = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
                             }
                             fg = "";
                         }
                         break;
                     default:
-                        itg8QZ = "";
+                        approvalStatusError = "";
                         // Any value other than Default or MapFromColumn is cast straight to
                         // SPContentApprovalStatusType. The two enums must therefore keep matching
                         // numeric values.
@@ -356,10 +356,10 @@ namespace ListUpdaterEngine
                 jq(item);
             }
 
-            itg8QZ = "";
+            approvalStatusError = "";
             if (ZLQ3L == u.º())
             {
-                itg8QZ = jw(true);
+                approvalStatusError = jw(true);
             }
             else if (dv != null)
             {
@@ -369,18 +369,18 @@ namespace ListUpdaterEngine
                 fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
                 // Here jw runs after dv's approval settings are copied into fl, as in the file
                 // overload.
-                itg8QZ = jw(true);
+                approvalStatusError = jw(true);
             }
 
             // The chain reads the item's site version family. On SharePoint Online with a dv, the
             // status is resolved again even when jw already reported an error.
             bool isOnline = item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
-            if (itg8QZ == "" || (isOnline && dv != null))
+            if (approvalStatusError == "" || (isOnline && dv != null))
             {
                 switch (fl.Metadata.FileContentApprovalStatus)
                 {
                     case ContentApprovalStatusOptions.Default:
-                        itg8QZ = "";
+                        approvalStatusError = "";
                         ff = SPContentApprovalStatusType.Pending;
                         fg = "";
                         break;
@@ -389,17 +389,17 @@ namespace ListUpdaterEngine
                         {
                             if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
                             {
-                                itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                                approvalStatusError = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
                             else
                             {
-                                itg8QZ = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                                approvalStatusError = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
                             }
                             fg = "";
                         }
                         break;
                     default:
-                        itg8QZ = "";
+                        approvalStatusError = "";
                         ff = (SPContentApprovalStatusType)fl.Metadata.FileContentApprovalStatus;
                         fg = "";
                         break;
@@ -732,9 +732,9 @@ namespace ListUpdaterEngine
                     }
                     xmw2z = string.Concat(xmw2z, u.aea(), fd);
                 }
-                if (itg8QZ != "")
+                if (approvalStatusError != "")
                 {
-                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), itg8QZ));
+                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), approvalStatusError));
                 }
                 // Progress is added only on this path and in HandleExistingFile. The empty-table
                 // return below does not add it.
@@ -915,9 +915,9 @@ namespace ListUpdaterEngine
                     }
                     xmw2z = string.Concat(xmw2z, u.aea(), fd);
                 }
-                if (itg8QZ != "")
+                if (approvalStatusError != "")
                 {
-                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), itg8QZ));
+                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), approvalStatusError));
                 }
                 awv += progress;
                 ZmeCY();

@@ -463,7 +463,7 @@ namespace ListUpdaterEngine {
                 ff = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Draft;
             }
             fg = "";
-            itg8QZ = "";
+            approvalStatusError = "";
             hd = u.vr();
         }
         private void ii(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 source) {

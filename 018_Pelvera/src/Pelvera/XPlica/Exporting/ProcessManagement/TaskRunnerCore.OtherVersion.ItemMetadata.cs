@@ -135,11 +135,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             }
                             xmw2z = xmw2z + s8MOg.p.adl() + gh;
                         }
-                        // An approval-status error from jr (itg8QZ) is merged into the item
+                        // An approval-status error from jr (approvalStatusError) is merged into the item
                         // message here.
-                        if (itg8QZ != "")
+                        if (approvalStatusError != "")
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afn() + itg8QZ);
+                            xmw2z = hq(xmw2z, s8MOg.p.afn() + approvalStatusError);
                         }
                         // A successful item that still carries a message gets the afo suffix on
                         // its status text, marking success with warnings.
@@ -270,9 +270,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             }
                             xmw2z = xmw2z + s8MOg.p.adl() + gh;
                         }
-                        if (itg8QZ != "")
+                        if (approvalStatusError != "")
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afn() + itg8QZ);
+                            xmw2z = hq(xmw2z, s8MOg.p.afn() + approvalStatusError);
                         }
                         if (bWxRE > 0 && xmw2z.Trim() != string.Empty)
                         {
@@ -347,18 +347,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             ld(listItem);
             le(listItem);
 
-            itg8QZ = "";
+            approvalStatusError = "";
             // A non-empty result from lo takes precedence, and the configured approval option is
             // then skipped entirely.
-            itg8QZ = lo(true);
+            approvalStatusError = lo(true);
 
-            if (itg8QZ == "")
+            if (approvalStatusError == "")
             {
                 switch (dr.Metadata.FileContentApprovalStatus)
                 {
                     case Pelvera.XPlica.Exporting.Model.ContentApprovalStatusOptions.None:
                         {
-                            itg8QZ = "";
+                            approvalStatusError = "";
                             // With no approval option the status defaults to Pending with no
                             // comment.
                             gj = Pelvera.XPlica.Exporting.XPlicaListManagement12.SPContentApprovalStatusType.Pending;
@@ -367,23 +367,23 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                     case Pelvera.XPlica.Exporting.Model.ContentApprovalStatusOptions.SharePointColumn:
                         {
-                            itg8QZ = li(fs, false);
+                            approvalStatusError = li(fs, false);
                             gk = t8jNQZ;
                             break;
                         }
                     case Pelvera.XPlica.Exporting.Model.ContentApprovalStatusOptions.MetadataFileColumn:
                         {
-                            // With no lookup row this option leaves itg8QZ, gj and gk at their
+                            // With no lookup row this option leaves approvalStatusError, gj and gk at their
                             // earlier values.
                             if (rows == null || rows.Length == 0)
                                 break;
-                            itg8QZ = li(rows[0][dr.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                            approvalStatusError = li(rows[0][dr.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             gk = rows[0][dr.Metadata.FileContentApprovalStatusComment].ToString();
                             break;
                         }
                     default:
                         {
-                            itg8QZ = "";
+                            approvalStatusError = "";
                             // Any other option value is cast directly to
                             // SPContentApprovalStatusType, so the two enums must keep matching
                             // numeric values.
