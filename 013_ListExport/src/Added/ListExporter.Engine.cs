@@ -56,7 +56,7 @@ namespace ListExport
         }
 
         /// <summary>The column set of the list being exported (InitializeExport fills it).</summary>
-        private ref ColumnCollectionView br3p0Z
+        private ref ColumnCollectionView ColumnSet
         {
             get { return ref _structure; }
         }

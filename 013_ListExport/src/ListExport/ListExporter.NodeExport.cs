@@ -278,7 +278,7 @@ namespace ListExport
                                 BuildCamlFilterDisplay(ExportSettings.ItemMetadataRules);
                                 hv = "";
                                 AddExportColumns();
-                                InitializeExport(drDtpZ, ref br3p0Z, true);
+                                InitializeExport(drDtpZ, ref ColumnSet, true);
                                 KSsPu = drDtpZ.__na125081a0ea7a5c88b26f709();
                                 strListname = drDtpZ.__na125081a0ea7a5c88b26f709();
                                 E1WXf = drDtpZ.__na125081a0ea7a5c88b26f709();

@@ -647,7 +647,7 @@ namespace ListExport
                                 BuildFilterQueryForVersion(ExportSettings.ItemMetadataRules);
                                 Prefix = "";
                                 EnsureDataColumns();
-                                LoadColumnSource(drDtpZ, ref br3p0Z, true);
+                                LoadColumnSource(drDtpZ, ref ColumnSet, true);
                                 KSsPu = drDtpZ.__na125081a0ea7a5c88b26f709();
                                 listUrl = drDtpZ.__na125081a0ea7a5c88b26f709();
                                 ListRootUrl = drDtpZ.__na125081a0ea7a5c88b26f709();

@@ -150,7 +150,7 @@ namespace ListExport
 
                                 if (this.pv.drDtpZ != null)
                                 {
-                                    this.pv.InitializeExport(this.pv.drDtpZ, ref this.pv.br3p0Z, true);
+                                    this.pv.InitializeExport(this.pv.drDtpZ, ref this.pv.ColumnSet, true);
 
                                     // Remembered so that a later call for the same target skips
                                     // the reconnect check above.

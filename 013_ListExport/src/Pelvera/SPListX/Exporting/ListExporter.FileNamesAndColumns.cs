@@ -759,7 +759,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 
 					// Create the metadata columns.
-					A8vZiZ.B9bLt(br3p0Z.bns.GetEnumerator());
+					A8vZiZ.B9bLt(ColumnSet.bns.GetEnumerator());
 				}
 				catch (ApplicationException appEx)
 				{
@@ -911,7 +911,7 @@ namespace Pelvera.SPListX.Exporting
 				// An unknown culture name throws before the loop, so no column is filled and only
 				// the outer log records the failure.
 				listCulture = new CultureInfo(item.__n1d5807abc8184973b577bed1(), false);
-				foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 enmDCol in br3p0Z.bns)
+				foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 enmDCol in ColumnSet.bns)
 				{
 					dataColumn = default(aa);
 					dispName = enmDCol.d6vDpZ();

@@ -453,9 +453,9 @@ namespace Pelvera.SPListX.Exporting
                         }
                     }
 
-                    // Field columns are added in the order of br3p0Z.azk. WriteMetadataRow writes
+                    // Field columns are added in the order of ColumnSet.azk. WriteMetadataRow writes
                     // cell values in that same order, so both must walk the same collection.
-                    A8vZiZ.B9bLt(br3p0Z.azk.GetEnumerator());
+                    A8vZiZ.B9bLt(ColumnSet.azk.GetEnumerator());
                 }
                 catch (System.ApplicationException ex)
                 {
@@ -599,11 +599,11 @@ namespace Pelvera.SPListX.Exporting
                 // The list's locale is used, so day and month order in date strings is read the
                 // way the site formats them.
                 culture = new System.Globalization.CultureInfo(listInfo.__n1d5807abc8184973b577bed1(), false);
-                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.azk)
+                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.azk)
                 {
                     field = new ac();
                     fieldKey = column.d6vDpZ();
-                    // Every column key in br3p0Z.azk must already have an entry in gb. The entry
+                    // Every column key in ColumnSet.azk must already have an entry in gb. The entry
                     // is updated and stored back at the same key.
                     field = (ac)gb[fieldKey];
                     rawValue = null;
@@ -806,7 +806,7 @@ namespace Pelvera.SPListX.Exporting
                             }
                             PopulateFieldValues(listInfo, useItemValues, itemValues, propertyValues);
                             ac field;
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.azk)
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.azk)
                             {
                                 try
                                 {

@@ -67,7 +67,7 @@ namespace Pelvera.SPListX.Exporting
 							E9JvAZ = A8vZiZ.SA5KrZ(bg.auw(), bg.з(), false);
 						}
 					}
-					A8vZiZ.B9bLt(br3p0Z.bqy.GetEnumerator());
+					A8vZiZ.B9bLt(ColumnSet.bqy.GetEnumerator());
 				}
 				catch (ApplicationException e)
 				{
@@ -290,7 +290,7 @@ namespace Pelvera.SPListX.Exporting
 			try
 			{
 				cultureInfo = new CultureInfo(context.__n1d5807abc8184973b577bed1(), false);
-				foreach (__nd840af5e531319a76129f339 item in br3p0Z.bqy)
+				foreach (__nd840af5e531319a76129f339 item in ColumnSet.bqy)
 				{
 					// The column struct is copied out of hy, changed, and stored back under the
 					// same key. Without the write-back, changes to wu would be lost.
@@ -718,7 +718,7 @@ namespace Pelvera.SPListX.Exporting
 							}
 							FillColumnValues(context, useFieldValues, fieldValues, properties);
 							ak column;
-							foreach (__nd840af5e531319a76129f339 field in br3p0Z.bqy)
+							foreach (__nd840af5e531319a76129f339 field in ColumnSet.bqy)
 							{
 								try
 								{

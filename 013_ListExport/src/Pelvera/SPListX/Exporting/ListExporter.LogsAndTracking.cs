@@ -411,9 +411,9 @@ namespace Pelvera.SPListX.Exporting
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 format = null;
                         if (hw.Metadata.ExportMetadataColumns == ExportMetadataColumnsOptions.ExportSelected)
                         {
-                            foreach (string columnName in br3p0Z.bqz.Keys)
+                            foreach (string columnName in ColumnSet.bqz.Keys)
                             {
-                                format = br3p0Z.bqz[columnName];
+                                format = ColumnSet.bqz[columnName];
                                 // A selected column with no format is still recorded, under its
                                 // own name with a fixed type text and a false flag.
                                 if (format == null)
@@ -427,7 +427,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Every known metadata format is recorded with a true flag when all
                             // columns are exported.
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataFormat in br3p0Z.bqy)
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataFormat in ColumnSet.bqy)
                             {
                                 uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
                             }

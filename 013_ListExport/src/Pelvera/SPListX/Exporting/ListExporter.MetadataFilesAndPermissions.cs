@@ -117,19 +117,19 @@ namespace Pelvera.SPListX.Exporting
                             }
                             // The column set is replaced with one limited to exactly the view's
                             // columns, so later writers see the same columns as metadataColumns.
-                            br3p0Z = new eVnf1Z(list, viewColumns.AsReadOnly());
+                            ColumnSet = new eVnf1Z(list, viewColumns.AsReadOnly());
                         }
                     }
                     else
                     {
                         {
                             // The requested view was not found. This switches the naming rule to
-                            // the file-name mask and reuses the column set already held in br3p0Z.
+                            // the file-name mask and reuses the column set already held in ColumnSet.
                             // metadataColumns stays empty in this case.
                             hw.Metadata.MetadataFileNameMaskSelection = MetadataOptions.MetadataFileNameConventions.UseFileNameMask;
                             viewName = string.Empty;
                             hy = new Hashtable();
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.bqy)
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.bqy)
                             {
                                 {
                                     if (!hy.Contains(column.d6vDpZ()))
@@ -150,9 +150,9 @@ namespace Pelvera.SPListX.Exporting
                     // Rebuilding the column set here also closes any open writer and disposes the
                     // previous column set. For that reason it must run before the writer is
                     // created below.
-                    CwoPMZ(drDtpZ, ref br3p0Z, false);
+                    CwoPMZ(drDtpZ, ref ColumnSet, false);
                     hy = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.bqy)
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.bqy)
                     {
                         {
                             if (!hy.Contains(column.d6vDpZ()))
@@ -371,7 +371,7 @@ namespace Pelvera.SPListX.Exporting
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
                                                     {
-                                                        var xmlFileWriter = new am(br3p0Z.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
+                                                        var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
                                                         xmlFileWriter.vLxPR();
                                                         xmlFileWriter.wTKg1();
                                                     }
@@ -412,7 +412,7 @@ namespace Pelvera.SPListX.Exporting
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
                                                     {
-                                                        var xmlFileWriter = new am(br3p0Z.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
+                                                        var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
                                                         xmlFileWriter.vLxPR();
                                                         xmlFileWriter.wTKg1();
                                                     }
@@ -672,7 +672,7 @@ namespace Pelvera.SPListX.Exporting
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
-                                                                var xmlFileWriter = new am(br3p0Z.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
+                                                                var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
                                                                 xmlFileWriter.vLxPR();
                                                                 xmlFileWriter.wTKg1();
                                                             }
@@ -703,7 +703,7 @@ namespace Pelvera.SPListX.Exporting
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
-                                                                var xmlFileWriter = new am(br3p0Z.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
+                                                                var xmlFileWriter = new am(ColumnSet.Vhpkg, hw.Metadata.MetadataFileExportPath, metadataFileName);
                                                                 xmlFileWriter.vLxPR();
                                                                 xmlFileWriter.wTKg1();
                                                             }

@@ -148,7 +148,7 @@ namespace Pelvera.SPListX.Exporting
                                 this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.A8vZiZ.FileName, metadataFileName, Guid.Empty, sourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
-                                    d definitionWriter = new d(this.br3p0Z.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
+                                    d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
                                     definitionWriter.vLxPR();
                                     definitionWriter.wTKg1();
                                 }
@@ -171,7 +171,7 @@ namespace Pelvera.SPListX.Exporting
                                 this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.A8vZiZ.FileName, metadataFileName, Guid.Empty, newSourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
-                                    d definitionWriter = new d(this.br3p0Z.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
+                                    d definitionWriter = new d(this.ColumnSet.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
                                     definitionWriter.vLxPR();
                                     definitionWriter.wTKg1();
                                 }

@@ -914,7 +914,7 @@ namespace Pelvera.SPListX.Exporting
                                             // and the item is skipped.
                                             if (drDtpZ != null)
                                             {
-                                                CwoPMZ(drDtpZ, ref br3p0Z, true);
+                                                CwoPMZ(drDtpZ, ref ColumnSet, true);
                                                 listName = drDtpZ.__na125081a0ea7a5c88b26f709();
 
                                                 if (fz.ListRuleSettings.ApplyExportCondition ||

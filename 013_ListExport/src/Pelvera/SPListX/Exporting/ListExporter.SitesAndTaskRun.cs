@@ -82,7 +82,7 @@ namespace Pelvera.SPListX.Exporting
                                 no(hw.ItemMetadataRules);
                                 iq = string.Empty;
                                 jwXnRZ();
-                                CwoPMZ(listInfo, ref br3p0Z, true);
+                                CwoPMZ(listInfo, ref ColumnSet, true);
                                 KSsPu = listInfo.__na125081a0ea7a5c88b26f709();
                                 currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
                                 E1WXf = listInfo.__na125081a0ea7a5c88b26f709();

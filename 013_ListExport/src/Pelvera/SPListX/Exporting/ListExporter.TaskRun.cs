@@ -694,18 +694,18 @@ namespace Pelvera.SPListX.Exporting
                         }
                         availableColumnsList.Add(new MetadataColumn(field));
                     }
-                    br3p0Z = new eVnf1Z(eListManager, viewFields.AsReadOnly());
+                    ColumnSet = new eVnf1Z(eListManager, viewFields.AsReadOnly());
                 }
                 else
                 {
-                    // An unknown view id falls back to the fields already in br3p0Z and forces
+                    // An unknown view id falls back to the fields already in ColumnSet and forces
                     // file-name-mask naming. No entries are added to availableColumnsList on this
                     // path.
                     fz.Metadata.MetadataFileNameMaskSelection = MetadataOptions.MetadataFileNameConventions.UseFileNameMask;
                     viewScope.Bmtde = string.Empty;
 
                     gb = new Hashtable();
-                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in br3p0Z.azk)
+                    foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in ColumnSet.azk)
                     {
                         if (!gb.Contains(field.d6vDpZ()))
                         {
@@ -716,11 +716,11 @@ namespace Pelvera.SPListX.Exporting
             }
             else
             {
-                // With no view, br3p0Z is refreshed from drDtpZ before its fields are read.
-                CwoPMZ(drDtpZ, ref br3p0Z, false);
+                // With no view, ColumnSet is refreshed from drDtpZ before its fields are read.
+                CwoPMZ(drDtpZ, ref ColumnSet, false);
 
                 gb = new Hashtable();
-                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in br3p0Z.azk)
+                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in ColumnSet.azk)
                 {
                     if (!gb.Contains(field.d6vDpZ()))
                     {
@@ -804,7 +804,7 @@ namespace Pelvera.SPListX.Exporting
                                 ke(eListManager);
                                 if (fz.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML)
                                 {
-                                    d xmlMgr = new d(br3p0Z.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.y55asZ);
+                                    d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.y55asZ);
                                     xmlMgr.vLxPR();
                                     xmlMgr.wTKg1();
                                 }
@@ -832,7 +832,7 @@ namespace Pelvera.SPListX.Exporting
                                 oENLoZ(eListManager.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, fileScope.y55asZ, ViewId, metadataFileTitle);
                                 if (fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
-                                    d xmlMgr = new d(br3p0Z.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.y55asZ);
+                                    d xmlMgr = new d(ColumnSet.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.y55asZ);
                                     xmlMgr.vLxPR();
                                     xmlMgr.wTKg1();
                                 }
