@@ -1,5 +1,5 @@
 // Missing CAML query nodes that CamlRuleBuilder composes (RuleExpression: one comparison on a field;
-// RuleGroup: And/Or of two or more rules; CompositeRule: the result of a group). C0xxtZ() gives the node's
+// RuleGroup: And/Or of two or more rules; CompositeRule: the result of a group). ToCaml() gives the node's
 // CAML text, which the builder wraps in its Where element. The builder hands one kind where the other is
 // declared, so each converts to the other.
 using System.Text;
@@ -17,7 +17,7 @@ namespace App.ExportFilters
         }
 
         /// <summary>The CAML text of the node.</summary>
-        public string C0xxtZ()
+        public string ToCaml()
         {
             return caml;
         }
@@ -47,7 +47,7 @@ namespace App.ExportFilters
             this.caml = caml ?? string.Empty;
         }
 
-        public string C0xxtZ()
+        public string ToCaml()
         {
             return caml;
         }
@@ -105,10 +105,10 @@ namespace App.ExportFilters
         private static CompositeRule Join(string op, CompositeRule[] rules)
         {
             // CAML joins take two operands: more are nested from the left.
-            string caml = rules[0] == null ? string.Empty : rules[0].C0xxtZ();
+            string caml = rules[0] == null ? string.Empty : rules[0].ToCaml();
             for (int i = 1; i < rules.Length; i++)
             {
-                string next = rules[i] == null ? string.Empty : rules[i].C0xxtZ();
+                string next = rules[i] == null ? string.Empty : rules[i].ToCaml();
                 caml = caml.Length == 0 ? next : "<" + op + ">" + caml + next + "</" + op + ">";
             }
             return new CompositeRule(caml);

@@ -465,7 +465,7 @@ namespace ListExport
                                         compositeRule = CompositeRule.bl(compositeRule, rulesCollectionObject[k]);
                                 }
 
-                                filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                                filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.ToCaml() + StringTable.ReadStringAt2600Len16();
                             }
                             #endregion
                             #region Combining a rule set with the last rule
@@ -478,7 +478,7 @@ namespace ListExport
                                     compositeRule = RuleGroup.bz(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
                                 else
                                     compositeRule = RuleGroup.xTt9XZ(new CompositeRule[] { rulesCollectionObject[0], ruleExpression });
-                                filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                                filterQuery = StringTable.ReadStringAt2488Len14() + compositeRule.ToCaml() + StringTable.ReadStringAt2600Len16();
                                 compositeRule = null;
                                 ruleExpression = null;
                             }

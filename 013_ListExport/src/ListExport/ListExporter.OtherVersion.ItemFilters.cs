@@ -467,7 +467,7 @@ namespace ListExport
                                         folderConditionValue = c.w.ts(folderConditionValue, ge[k]);
                                     }
                                 }
-                                ListUrl = a.ExportStrings.akk() + folderConditionValue.C0xxtZ() + a.ExportStrings.akl();
+                                ListUrl = a.ExportStrings.akk() + folderConditionValue.ToCaml() + a.ExportStrings.akl();
                             }
                             else
                             {
@@ -482,7 +482,7 @@ namespace ListExport
                                 {
                                     folderConditionValue = c.aa.xTt9XZ(new c.w[] { ge.First(), condition });
                                 }
-                                ListUrl = a.ExportStrings.akk() + folderConditionValue.C0xxtZ() + a.ExportStrings.akl();
+                                ListUrl = a.ExportStrings.akk() + folderConditionValue.ToCaml() + a.ExportStrings.akl();
                                 folderConditionValue = null;
                                 condition = null;
                             }

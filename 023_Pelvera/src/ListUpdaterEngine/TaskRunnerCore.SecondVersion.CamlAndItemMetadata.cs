@@ -43,7 +43,7 @@ namespace ListUpdaterEngine
 					// to it. This branch is checked first so that an existing combination is never
 					// replaced by a fresh single condition.
 					combined = CombineCondition(combined, joinOperator, compareOperator, fieldName, fieldType, fieldValue);
-					whereClause = string.Concat(a.y.anw(), combined.C0xxtZ(), a.y.anx());
+					whereClause = string.Concat(a.y.anw(), combined.ToCaml(), a.y.anx());
 					// With no join operator there is nothing to chain onto, so both ref values are
 					// cleared and the next call starts a new filter from scratch.
 					if (string.IsNullOrEmpty(joinOperator))
@@ -57,15 +57,15 @@ namespace ListUpdaterEngine
 					// Only a single condition exists so far; the new field is merged with it to
 					// make the first combined filter, and condition is left as it is.
 					combined = CombineCondition(condition, joinOperator, compareOperator, fieldName, fieldType, fieldValue);
-					whereClause = string.Concat(a.y.anw(), combined.C0xxtZ(), a.y.anx());
+					whereClause = string.Concat(a.y.anw(), combined.ToCaml(), a.y.anx());
 				}
 				else
 				{
 					// This is the first field, so a lone condition is created. CreateCondition
-					// returns null for an unknown operator, which would make C0xxtZ throw and end
+					// returns null for an unknown operator, which would make ToCaml throw and end
 					// in the catch block.
 					condition = CreateCondition(compareOperator, fieldName, fieldType, fieldValue);
-					whereClause = string.Concat(a.y.anw(), condition.C0xxtZ(), a.y.anx());
+					whereClause = string.Concat(a.y.anw(), condition.ToCaml(), a.y.anx());
 				}
 			}
 			catch (Exception ex)
@@ -88,7 +88,7 @@ namespace ListUpdaterEngine
 			try
 			{
 				// If neither join value matches, or the compare operator matches no branch,
-				// combined stays null. BuildWhereClause would then fail on combined.C0xxtZ() and
+				// combined stays null. BuildWhereClause would then fail on combined.ToCaml() and
 				// return an empty clause.
 				if (string.Equals(joinOperator, a.y.ant(), StringComparison.InvariantCultureIgnoreCase))
 				{

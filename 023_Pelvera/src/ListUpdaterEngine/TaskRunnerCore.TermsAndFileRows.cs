@@ -288,7 +288,7 @@ namespace ListUpdaterEngine
 				{
 					combinedCondition = mc(combinedCondition, direction, sourceType, webUrl, managedMetadataId, value);
 
-					query = b.y.ajk() + combinedCondition.C0xxtZ() + b.y.ajl();
+					query = b.y.ajk() + combinedCondition.ToCaml() + b.y.ajl();
 
 					// With no direction, the chain cannot be extended further, so both refs are
 					// reset and the next call starts a fresh condition.
@@ -305,7 +305,7 @@ namespace ListUpdaterEngine
 					// single condition stays in its ref.
 					combinedCondition = mc(condition, direction, sourceType, webUrl, managedMetadataId, value);
 
-					query = b.y.ajk() + combinedCondition.C0xxtZ() + b.y.ajl();
+					query = b.y.ajk() + combinedCondition.ToCaml() + b.y.ajl();
 				}
 				else
 				{
@@ -313,7 +313,7 @@ namespace ListUpdaterEngine
 					// and the catch returns an empty query.
 					condition = md(sourceType, webUrl, managedMetadataId, value);
 
-					query = b.y.ajk() + condition.C0xxtZ() + b.y.ajl();
+					query = b.y.ajk() + condition.ToCaml() + b.y.ajl();
 				}
 			}
 			catch (Exception ex)

@@ -153,7 +153,7 @@ namespace App.ExportFilters {
                     composite = BuildCompositeRule(composite, joinOperator, operatorText, fieldName, fieldType, fieldValue);
                     if (composite != null)
                     {
-                        query = StringTable.ReadStringAt2488Len14() + composite.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                        query = StringTable.ReadStringAt2488Len14() + composite.ToCaml() + StringTable.ReadStringAt2600Len16();
                     }
                     // An empty join operator ends the chain, so the next rule starts a new filter
                     // rather than joining this one.
@@ -168,7 +168,7 @@ namespace App.ExportFilters {
                     composite = BuildCompositeRule(expression, joinOperator, operatorText, fieldName, fieldType, fieldValue);
                     if (composite != null)
                     {
-                        query = StringTable.ReadStringAt2488Len14() + composite.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                        query = StringTable.ReadStringAt2488Len14() + composite.ToCaml() + StringTable.ReadStringAt2600Len16();
                     }
                 }
                 else if (rule.DisplayRule.Contains(StringTable.ReadStringAt118Len14()))
@@ -183,7 +183,7 @@ namespace App.ExportFilters {
                     {
                         GetDateRange(DateRangeEnum.ChangedOnToday, out time, out time2);
                         expression = RuleExpression.xTK6ZZ(fieldName, fieldType, time2.ToString(StringTable.Җ()));
-                        query = StringTable.ReadStringAt2488Len14() + expression.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                        query = StringTable.ReadStringAt2488Len14() + expression.ToCaml() + StringTable.ReadStringAt2600Len16();
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt38738Len18(), StringComparison.InvariantCultureIgnoreCase))
                     {
@@ -191,7 +191,7 @@ namespace App.ExportFilters {
                         // The field type is forced to the date type here, whereas the branch above
                         // passes the column's own type.
                         expression = RuleExpression.xTK6ZZ(fieldName, StringTable.Ү(), time2.ToString(StringTable.Җ()));
-                        query = StringTable.ReadStringAt2488Len14() + expression.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                        query = StringTable.ReadStringAt2488Len14() + expression.ToCaml() + StringTable.ReadStringAt2600Len16();
                     }
                     else if (operatorText.Contains(StringTable.ReadStringAt43390Len70()))
                     {
@@ -204,7 +204,7 @@ namespace App.ExportFilters {
                         composite = BuildDateRangeRule(operatorText, fieldName);
                         if (composite != null)
                         {
-                            query = StringTable.ReadStringAt2488Len14() + composite.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                            query = StringTable.ReadStringAt2488Len14() + composite.ToCaml() + StringTable.ReadStringAt2600Len16();
                         }
                     }
                 }
@@ -213,7 +213,7 @@ namespace App.ExportFilters {
                     expression = BuildExpression(operatorText, fieldName, fieldType, fieldValue);
                     if (expression != null)
                     {
-                        query = StringTable.ReadStringAt2488Len14() + expression.C0xxtZ() + StringTable.ReadStringAt2600Len16();
+                        query = StringTable.ReadStringAt2488Len14() + expression.ToCaml() + StringTable.ReadStringAt2600Len16();
                     }
                     else
                     {

@@ -112,7 +112,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         // The combined expression is wrapped in the opening and closing text from
                         // ә and Ө before it is stored in clImz.
-                        clImz = b.ar.ә() + currentGroup.C0xxtZ() + b.ar.Ө();
+                        clImz = b.ar.ә() + currentGroup.ToCaml() + b.ar.Ө();
                     }
                     else
                     {
@@ -126,7 +126,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             currentGroup = b.q.xTt9XZ(new b.o[] {he[0], currentRule});
                         }
-                        clImz = b.ar.ә() + currentGroup.C0xxtZ() + b.ar.Ө();
+                        clImz = b.ar.ә() + currentGroup.ToCaml() + b.ar.Ө();
                         // Both are reset after the final join so that no state reaches a later
                         // call.
                         currentGroup = null;

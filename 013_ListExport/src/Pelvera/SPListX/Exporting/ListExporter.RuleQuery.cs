@@ -934,7 +934,7 @@ namespace Pelvera.SPListX.Exporting
                                     joinOperater = b.f.bl(gr[0], gr[1]);
                                 }
 
-                                clImz = be.abo() + joinOperater.C0xxtZ() + be.abp();
+                                clImz = be.abo() + joinOperater.ToCaml() + be.abp();
                             }
                             else
                             {
@@ -949,7 +949,7 @@ namespace Pelvera.SPListX.Exporting
                                     joinOperater = b.g.xTt9XZ(new b.f[] { gr[0], andOperater });
                                 }
 
-                                clImz = be.abo() + joinOperater.C0xxtZ() + be.abp();
+                                clImz = be.abo() + joinOperater.ToCaml() + be.abp();
                             }
                         }
                         else

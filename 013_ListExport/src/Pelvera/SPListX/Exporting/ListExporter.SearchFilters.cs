@@ -109,7 +109,7 @@ namespace Pelvera.SPListX.Exporting
                                     booleanExpression = b.i.co(booleanExpression, this.jr[k]);
                                 }
                             }
-                            this.clImz = bg.aoq() + booleanExpression.C0xxtZ() + bg.aor();
+                            this.clImz = bg.aoq() + booleanExpression.ToCaml() + bg.aor();
                         }
                         else
                         {
@@ -123,7 +123,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 booleanExpression = b.r.xTt9XZ(new b.i[] { jr[0], parserTree });
                             }
-                            this.clImz = bg.aoq() + booleanExpression.C0xxtZ() + bg.aor();
+                            this.clImz = bg.aoq() + booleanExpression.ToCaml() + bg.aor();
                             booleanExpression = null;
                             parserTree = null;
                         }
