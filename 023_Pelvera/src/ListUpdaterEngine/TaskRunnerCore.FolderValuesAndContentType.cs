@@ -370,15 +370,15 @@ namespace ListUpdaterEngine
 
 		private void mu(ItemReference reference)
 		{
-			qnBPAZ = string.Empty;
-			AXP7rZ = string.Empty;
+			listTemplateId = string.Empty;
+			listBaseType = string.Empty;
 
 			try
 			{
 				if (reference != null)
 				{
-					qnBPAZ = reference.__nc70b9b68fafe49b265fd7b7b().ToString();
-					AXP7rZ = reference.__n44743630dc4ac83e8f128480().ToString();
+					listTemplateId = reference.__nc70b9b68fafe49b265fd7b7b().ToString();
+					listBaseType = reference.__n44743630dc4ac83e8f128480().ToString();
 				}
 			}
 			catch (Exception ex)

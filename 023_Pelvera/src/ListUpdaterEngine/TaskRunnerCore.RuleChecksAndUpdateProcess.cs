@@ -228,8 +228,8 @@ namespace ListUpdaterEngine
             ih = string.Empty;
             BP2AZ = string.Empty;
             PjDBl = string.Empty;
-            qnBPAZ = string.Empty;
-            AXP7rZ = string.Empty;
+            listTemplateId = string.Empty;
+            listBaseType = string.Empty;
             ii = b.y.acc();
             ij = b.y.acc();
             ik = string.Empty;

@@ -518,7 +518,7 @@ namespace ListUpdaterEngine
 					this.en = rows[0];
 					this.R18Bs(this.en);
 				}
-				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.qnBPAZ, this.AXP7rZ, false);
+				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
 				this.pjszUZ(item);
 			}
 			else if (this.ZLQ3L == a.y.ώ() || this.ZLQ3L == a.y.Э())
@@ -528,7 +528,7 @@ namespace ListUpdaterEngine
 					this.de = true;
 					this.en = rows[0];
 				}
-				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.qnBPAZ, this.AXP7rZ, false);
+				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
 				this.pjszUZ(item);
 			}
 			// Delete actions skip every metadata step; only the file properties gathered above

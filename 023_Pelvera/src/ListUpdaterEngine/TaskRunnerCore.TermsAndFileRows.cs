@@ -766,7 +766,7 @@ namespace ListUpdaterEngine
 					// Only this mode passes the row to R18Bs before kp runs.
 					R18Bs(it);
 				}
-				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
 				pjszUZ(spFile);
 			}
 
@@ -777,7 +777,7 @@ namespace ListUpdaterEngine
 					hi = true;
 					it = rows[0];
 				}
-				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
 				pjszUZ(spFile);
 			}
 

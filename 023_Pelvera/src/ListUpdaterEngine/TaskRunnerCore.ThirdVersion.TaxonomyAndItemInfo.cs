@@ -467,12 +467,12 @@ namespace ListUpdaterEngine {
             hd = u.vr();
         }
         private void ii(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 source) {
-            qnBPAZ = string.Empty;
-            AXP7rZ = string.Empty;
+            listTemplateId = string.Empty;
+            listBaseType = string.Empty;
             try {
                 if ((object)source != null) {
-                    qnBPAZ = source.__nc70b9b68fafe49b265fd7b7b().ToString();
-                    AXP7rZ = source.__n44743630dc4ac83e8f128480().ToString();
+                    listTemplateId = source.__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listBaseType = source.__n44743630dc4ac83e8f128480().ToString();
                 }
             } catch (System.Exception ex) {
                 __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.alc(), u.apb(), ex.Message);

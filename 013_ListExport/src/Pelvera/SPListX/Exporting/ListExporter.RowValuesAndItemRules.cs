@@ -586,7 +586,7 @@ namespace Pelvera.SPListX.Exporting
                         pXiaR(item);
                         // Built-in properties go in before the field values, so that a field whose
                         // internal name matches a built-in column overwrites it.
-                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, AXP7rZ, qnBPAZ, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, item.__nb51a80b70327edd44be69cbd().ToString());
+                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, item.__nb51a80b70327edd44be69cbd().ToString());
                         string error = string.Empty;
                         ns(item);
                         if (qFzLeZ != null && !String.IsNullOrEmpty(hg))
@@ -650,7 +650,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         pXiaR(file);
                         string error = string.Empty;
-                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, AXP7rZ, qnBPAZ, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, file.__nb51a80b70327edd44be69cbd().ToString());
+                        nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, file.__nb51a80b70327edd44be69cbd().ToString());
                         pjszUZ(file);
                         var result = nt(out error, hg, hj);
                         if (result == MetadataRuleValidationResult.Satisfied && hw.ItemRuleSettings.ExportIfRuleSatisfied)
@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                 if (hw.ListRuleSettings.ApplyExportCondition && hw.MetadataRules.Count > 0)
                 {
                     pXiaR();
-                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.TsD6oZ().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.TsD6oZ().__n8656618e6938e81df7f94dcc(), list.TsD6oZ().__n8656618e6938e81df7f94dcc(), AXP7rZ, qnBPAZ, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.TsD6oZ().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.TsD6oZ().__n8656618e6938e81df7f94dcc(), list.TsD6oZ().__n8656618e6938e81df7f94dcc(), listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
                     var error = string.Empty;
                     MetadataRuleValidationResult result = nt(out error, he, null);
                     if (result == MetadataRuleValidationResult.Satisfied && hw.ListRuleSettings.ExportIfRuleSatisfied)
@@ -753,7 +753,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         pXiaR(folder);
                         var error = string.Empty;
-                        nr(KUZEz, gs, 0, gp, gt, y0wycZ, hc, ha, Lg3ShZ, gu, AXP7rZ, qnBPAZ, true, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                        nr(KUZEz, gs, 0, gp, gt, y0wycZ, hc, ha, Lg3ShZ, gu, listBaseType, listTemplateId, true, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
                         ns(folder);
                         MetadataRuleValidationResult result = nt(out error, hf, hk);
                         if (result == MetadataRuleValidationResult.Satisfied && hw.FolderRuleSettings.ExportIfRuleSatisfied)
@@ -993,14 +993,14 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         private void ny(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list)
         {
-            qnBPAZ = string.Empty;
-            AXP7rZ = string.Empty;
+            listTemplateId = string.Empty;
+            listBaseType = string.Empty;
             try
             {
                 if (list != null)
                 {
-                    qnBPAZ = list.__nc70b9b68fafe49b265fd7b7b().ToString();
-                    AXP7rZ = list.__n44743630dc4ac83e8f128480().ToString();
+                    listTemplateId = list.__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listBaseType = list.__n44743630dc4ac83e8f128480().ToString();
                     oAwdGZ = list.TsD6oZ().RelativeUrl;
                     gy = list.BYp5WZ();
                     gw = list.TsD6oZ().RelativeUrl;
@@ -1026,8 +1026,8 @@ namespace Pelvera.SPListX.Exporting
             BP2AZ = string.Empty;
             PjDBl = string.Empty;
             gv = string.Empty;
-            qnBPAZ = string.Empty;
-            AXP7rZ = string.Empty;
+            listTemplateId = string.Empty;
+            listBaseType = string.Empty;
             hb = string.Empty;
             try
             {
@@ -1048,8 +1048,8 @@ namespace Pelvera.SPListX.Exporting
                     hb = item.__n4c7869d08b6753c8fb8f4e0c();
                     jc = item.__naca6d4e37debfe7d592652fd();
                     gy = item.xmaZdZ().BYp5WZ();
-                    qnBPAZ = item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b().ToString();
-                    AXP7rZ = item.xmaZdZ().__n44743630dc4ac83e8f128480().ToString();
+                    listTemplateId = item.xmaZdZ().__nc70b9b68fafe49b265fd7b7b().ToString();
+                    listBaseType = item.xmaZdZ().__n44743630dc4ac83e8f128480().ToString();
                     hOgfZZ = item.__n35486bd99d56c30be7b46863();
                     oAwdGZ = item.__nd8854e557838932bfe799d76().RelativeUrl;
                     BP2AZ = item.wnHs5Z();

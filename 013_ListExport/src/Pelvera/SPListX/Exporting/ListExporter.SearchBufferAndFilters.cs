@@ -220,8 +220,8 @@ namespace Pelvera.SPListX.Exporting
             PjDBl = string.Empty;
             hl = string.Empty;
             y0wycZ = string.Empty;
-            qnBPAZ = string.Empty;
-            AXP7rZ = string.Empty;
+            listTemplateId = string.Empty;
+            listBaseType = string.Empty;
             hm = string.Empty;
             oAwdGZ = string.Empty;
             hn = string.Empty;
