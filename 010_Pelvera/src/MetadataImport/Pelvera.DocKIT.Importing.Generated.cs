@@ -274,9 +274,9 @@ namespace MetadataImport
 			}
 			else
 			{
-				// PNbtMZ may rewrite p_strWorkbookName through ref, so the adapter text below must
+				// GenerateConnectionString may rewrite p_strWorkbookName through ref, so the adapter text below must
 				// use the value as it stands after this call.
-				strBuilder = new System.Text.StringBuilder(Evaluation.ConnectionStringBuilder.PNbtMZ(p_strMetadataFile, ref p_strWorkbookName));
+				strBuilder = new System.Text.StringBuilder(Evaluation.ConnectionStringBuilder.GenerateConnectionString(p_strMetadataFile, ref p_strWorkbookName));
 				
 				try
 				{
@@ -435,7 +435,7 @@ namespace MetadataImport
 			}
 			else
 			{
-				strBuilder = new System.Text.StringBuilder(Evaluation.ConnectionStringBuilder.PNbtMZ(p_strMetadataFile, ref p_strWorkbookName));
+				strBuilder = new System.Text.StringBuilder(Evaluation.ConnectionStringBuilder.GenerateConnectionString(p_strMetadataFile, ref p_strWorkbookName));
 				try
 				{
 					// This adapter gets a connection string instead of an open connection, so it
@@ -805,11 +805,11 @@ namespace MetadataImport
 				else
 				{
 					// ConnectionString goes in as the workbook name and is replaced by whatever
-					// PNbtMZ hands back through ref. That returned value is what the select text
+					// GenerateConnectionString hands back through ref. That returned value is what the select text
 					// below uses.
 					string strSourceWorkbookNameA	= ConnectionString;
 					System.Text.StringBuilder strBuilder = 
-						new System.Text.StringBuilder(Evaluation.ConnectionStringBuilder.PNbtMZ(MetadataFilePath, ref strSourceWorkbookNameA));
+						new System.Text.StringBuilder(Evaluation.ConnectionStringBuilder.GenerateConnectionString(MetadataFilePath, ref strSourceWorkbookNameA));
 					ConnectionString = strSourceWorkbookNameA;
 					
 					try

@@ -43,7 +43,7 @@ Partial Public Class ActivityLogExporter
         Dim APUActivity As Long
         Dim IsCommandExecute As Boolean = False
         Try
-            StrBuilder = New System.Text.StringBuilder(AppUtilities.ConnectionStrings.PNbtMZ(ActivityLogPath & ResourceStrings.crg(), CompName))
+            StrBuilder = New System.Text.StringBuilder(AppUtilities.ConnectionStrings.GenerateConnectionString(ActivityLogPath & ResourceStrings.crg(), CompName))
             ActivityConn = New OleDbConnection(StrBuilder.ToString())
             ActivityConn.Open()
             RecordsCount = 0
@@ -245,7 +245,7 @@ Partial Public Class ActivityLogExporter
         Dim WorksheetName As String
         Dim IsCommandExecute As Boolean = False
         Try
-            StrBuilder = New System.Text.StringBuilder(AppUtilities.ConnectionStrings.PNbtMZ(ActivityLogPath & ResourceStrings.cpu(), CompName))
+            StrBuilder = New System.Text.StringBuilder(AppUtilities.ConnectionStrings.GenerateConnectionString(ActivityLogPath & ResourceStrings.cpu(), CompName))
             ActivityConn = New OleDbConnection(StrBuilder.ToString())
             ActivityConn.Open()
             RecordsCount = 0

@@ -8,7 +8,7 @@
 '   FilterableActivityPageView and ActivityPageBrowserView with their banner and footer texts in reach; (project imports)
 '   __nbec8abae0917a0e0aa42811c = IFilterableActivityPageView, TaskReportPage = the built settings report TaskSummaryViewer;
 ' - in the namespace the page imports (__n5cfafea905d0f6f37deb5ea0): the grid callbacks (the built viewer's
-'   AddGridViewRowCallBack, InsertGridViewRowCallBack, ClearGridCallBack, a column add), SheetReader.PNbtMZ = 027's
+'   AddGridViewRowCallBack, InsertGridViewRowCallBack, ClearGridCallBack, a column add), SheetReader.GenerateConnectionString = 027's
 '   Contracts.ConnectionStringBuilder (an activity log's OLE DB connection string) and SourceType (the content type and
 '   column kinds of the library settings: 0 reused, 2 partly reused, as the built viewer reads them);
 ' - ValueFormatter (project import) = 027's TextUtilities.FilterQuoter, a row filter's quoted value;
@@ -205,8 +205,8 @@ Namespace __n5cfafea905d0f6f37deb5ea0
         Private Sub New()
         End Sub
 
-        Public Shared Function PNbtMZ(ByVal filePath As String, ByRef tableName As String) As String
-            Return Contracts.ConnectionStringBuilder.PNbtMZ(filePath, tableName)
+        Public Shared Function GenerateConnectionString(ByVal filePath As String, ByRef tableName As String) As String
+            Return Contracts.ConnectionStringBuilder.GenerateConnectionString(filePath, tableName)
         End Function
     End Class
 

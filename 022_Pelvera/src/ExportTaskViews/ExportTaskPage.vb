@@ -882,7 +882,7 @@ Partial Public Class ExportTaskPage
 
         Try
 
-            Dim connectionText As New System.Text.StringBuilder(SheetReader.PNbtMZ(ActivityLogPath & MessageText.cnb(), provider))
+            Dim connectionText As New System.Text.StringBuilder(SheetReader.GenerateConnectionString(ActivityLogPath & MessageText.cnb(), provider))
             connection = New OleDb.OleDbConnection(connectionText.ToString)
             connection.Open()
 
@@ -1088,7 +1088,7 @@ Partial Public Class ExportTaskPage
         Dim provider As String = MessageText.cna()
         Try
 
-            Dim connectionText As New System.Text.StringBuilder(SheetReader.PNbtMZ(ActivityLogPath & MessageText.cnk(), provider))
+            Dim connectionText As New System.Text.StringBuilder(SheetReader.GenerateConnectionString(ActivityLogPath & MessageText.cnk(), provider))
             connection = New OleDb.OleDbConnection(connectionText.ToString)
             connection.Open()
 
@@ -1230,7 +1230,7 @@ Partial Public Class ExportTaskPage
 
         Try
 
-            Dim connectionText As New System.Text.StringBuilder(SheetReader.PNbtMZ(ActivityLogPath & MessageText.cnb(), provider))
+            Dim connectionText As New System.Text.StringBuilder(SheetReader.GenerateConnectionString(ActivityLogPath & MessageText.cnb(), provider))
             connection = New OleDb.OleDbConnection(connectionText.ToString)
             connection.Open()
 

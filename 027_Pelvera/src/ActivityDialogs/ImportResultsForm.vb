@@ -517,7 +517,7 @@ Partial Public Class ImportResultsForm
             Dim getTotalCount As String
 
             Try
-                Dim dbconnection As New System.Text.StringBuilder(ConnectionStringBuilder.PNbtMZ(ActivityLogPath + ResourceStrings.egs(), connectionMessage))
+                Dim dbconnection As New System.Text.StringBuilder(ConnectionStringBuilder.GenerateConnectionString(ActivityLogPath + ResourceStrings.egs(), connectionMessage))
                 Nativeconncetion = New System.Data.OleDb.OleDbConnection(dbconnection.ToString())
 
                 Nativeconncetion.Open()

@@ -53,7 +53,7 @@ Namespace Contracts
         Private Sub New()
         End Sub
 
-        Public Shared Function PNbtMZ(ByVal filePath As String, ByRef tableName As String) As String
+        Public Shared Function GenerateConnectionString(ByVal filePath As String, ByRef tableName As String) As String
             Return ConnectionStringHelper.Build(filePath, tableName)
         End Function
     End Class

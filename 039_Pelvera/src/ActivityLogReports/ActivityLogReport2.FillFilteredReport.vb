@@ -34,7 +34,7 @@ Partial Public Class ActivityLogReport2
         Dim dValue As Double
         Dim dValueNoOfItems As Double
         Try
-            Builder = New StringBuilder(ConnectionStringBuilder.PNbtMZ(ActivityLogPath & gsm(), password))
+            Builder = New StringBuilder(ConnectionStringBuilder.GenerateConnectionString(ActivityLogPath & gsm(), password))
             Connection = New OleDbConnection(Builder.ToString())
             Connection.Open()
 
@@ -202,7 +202,7 @@ Partial Public Class ActivityLogReport2
         Dim dValueNoOfItems As Double
 
         Try
-            Builder = New StringBuilder(ConnectionStringBuilder.PNbtMZ(ActivityLogPath & grx(), password))
+            Builder = New StringBuilder(ConnectionStringBuilder.GenerateConnectionString(ActivityLogPath & grx(), password))
             Connection = New OleDbConnection(Builder.ToString())
             Connection.Open()
             lnTotalCount = 0

@@ -30,7 +30,7 @@ Partial Public Class ActivityLogReport2
         Dim blueValue As Double
         Try
             ' Create the connection object
-            activitylogquery = New StringBuilder(Contracts.ConnectionStringBuilder.PNbtMZ(String.Concat(ActivityLogPath, ReportStrings.grx()), providerText))
+            activitylogquery = New StringBuilder(Contracts.ConnectionStringBuilder.GenerateConnectionString(String.Concat(ActivityLogPath, ReportStrings.grx()), providerText))
             _Con = New OleDbConnection(activitylogquery.ToString)
             ' open the connection
             _Con.Open()

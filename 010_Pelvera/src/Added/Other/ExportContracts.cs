@@ -128,7 +128,7 @@ namespace ExportContracts
     public static class FileConnectionBuilder
     {
         /// <summary>The connection string of the file; the table/sheet name to read comes back in tableName.</summary>
-        public static string PNbtMZ(string filePath, ref string tableName)
+        public static string GenerateConnectionString(string filePath, ref string tableName)
         {
             return FileInfoFetcher.GenerateConnectionString(filePath, ref tableName);
         }

@@ -32,7 +32,7 @@ namespace Evaluation
     public static class ConnectionStringBuilder
     {
         /// <summary>The OLE DB connection string of a metadata file; the sheet to read comes back in sheetName.</summary>
-        public static string PNbtMZ(string filePath, ref string sheetName)
+        public static string GenerateConnectionString(string filePath, ref string sheetName)
         {
             return Pelvera.DocKIT.FileInfoFetcher.GenerateConnectionString(filePath, ref sheetName);
         }

@@ -2201,7 +2201,7 @@ namespace App.Models
                     StringBuilder connectionString = null;
                     string errorMessage = Messages.cep();
                     string query = string.Empty;
-                    connectionString = new StringBuilder(ExportContracts.FileConnectionBuilder.PNbtMZ(filePath, ref errorMessage));
+                    connectionString = new StringBuilder(ExportContracts.FileConnectionBuilder.GenerateConnectionString(filePath, ref errorMessage));
                     connection = new OleDbConnection(connectionString.ToString());
                     try
                     {

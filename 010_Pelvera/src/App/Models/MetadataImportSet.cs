@@ -247,7 +247,7 @@ namespace App.Models
 			{
 				// h is passed by ref, so the builder can change the sheet name used by both
 				// queries below.
-				StringBuilder stringBuilder = new StringBuilder(FileConnectionBuilder.PNbtMZ(e, ref h));
+				StringBuilder stringBuilder = new StringBuilder(FileConnectionBuilder.GenerateConnectionString(e, ref h));
 				try
 				{
 					oleDbConnection = new OleDbConnection(stringBuilder.ToString());
@@ -411,7 +411,7 @@ namespace App.Models
 			}
 			else
 			{
-				StringBuilder stringBuilder = new StringBuilder(FileConnectionBuilder.PNbtMZ(e, ref h));
+				StringBuilder stringBuilder = new StringBuilder(FileConnectionBuilder.GenerateConnectionString(e, ref h));
 				try
 				{
 					oleDbDataAdapter = new OleDbDataAdapter(string.Format(Messages.bld(), h), stringBuilder.ToString());
