@@ -166,7 +166,7 @@ namespace DocumentImport
                                     List<MappingDomains> domains = permissionSettings.PermissionsMapping.DomainsList;
                                     string mappedAccount = string.Empty;
                                     new global::Evaluation.DomainContext();
-                                    string domainName = DomainHelper.quDruZ(value);
+                                    string domainName = DomainHelper.GetDomainName(value);
                                     string accountName = DomainHelper.umsqI(value);
                                     using (IEnumerator<MappingDomains> enumerator = domains.GetEnumerator())
                                         while (enumerator.MoveNext())

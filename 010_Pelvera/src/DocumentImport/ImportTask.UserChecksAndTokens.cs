@@ -836,7 +836,7 @@ namespace DocumentImport
                     // The user name is split into domain and account. A source entry may list
                     // several domains separated by commas, and the spaces around each one are
                     // trimmed before the comparison.
-                    string domainName = ExportDb.quDruZ(userName);
+                    string domainName = ExportDb.GetDomainName(userName);
                     string accountName = ExportDb.umsqI(userName);
                     foreach (MappingDomains domainMapping in xp)
                     {

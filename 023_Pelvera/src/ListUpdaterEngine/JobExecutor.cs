@@ -177,7 +177,7 @@ namespace ListUpdaterEngine
                             List<MappingDomains> domainsList = this.dx.PermissionsMapping.DomainsList;
                             string destinationUser = string.Empty;
                             LoginNameParser loginNameParser = new LoginNameParser();
-                            string sourceDomain = loginNameParser.quDruZ(sourceUser);
+                            string sourceDomain = loginNameParser.GetDomainName(sourceUser);
                             string sourceUserName = loginNameParser.umsqI(sourceUser);
                             foreach (MappingDomains domain in domainsList)
                             {
@@ -344,7 +344,7 @@ namespace ListUpdaterEngine
                             List<MappingDomains> domainsList = this.dx.PermissionsMapping.DomainsList;
                             string destinationUser = string.Empty;
                             LoginNameParser loginNameParser = new LoginNameParser();
-                            string sourceDomain = loginNameParser.quDruZ(sourceUser);
+                            string sourceDomain = loginNameParser.GetDomainName(sourceUser);
                             string sourceUserName = loginNameParser.umsqI(sourceUser);
                             foreach (MappingDomains domain in domainsList)
                             {

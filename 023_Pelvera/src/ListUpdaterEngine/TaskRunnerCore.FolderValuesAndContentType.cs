@@ -252,7 +252,7 @@ namespace ListUpdaterEngine
 
 								AccountNameParser accountParser = new AccountNameParser();
 
-								string domainName = accountParser.quDruZ(sourceValue), userName = accountParser.umsqI(sourceValue);
+								string domainName = accountParser.GetDomainName(sourceValue), userName = accountParser.umsqI(sourceValue);
 
 								foreach (MappingDomains domainMapping in domainsList)
 								{

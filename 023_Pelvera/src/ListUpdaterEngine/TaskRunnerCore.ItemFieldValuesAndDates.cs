@@ -268,7 +268,7 @@ namespace ListUpdaterEngine
                                             {
                                                 List<Pelvera.DocKIT.Controls.MappingDomains> domainMappings = he.PermissionsMapping.DomainsList;
                                                 __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
-                                                string domainName = accountParser.quDruZ(userName);
+                                                string domainName = accountParser.GetDomainName(userName);
                                                 string accountName = accountParser.umsqI(userName);
                                                 mappedName = userName;
                                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainMappings)

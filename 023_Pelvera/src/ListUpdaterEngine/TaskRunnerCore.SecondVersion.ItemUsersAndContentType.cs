@@ -152,7 +152,7 @@ namespace ListUpdaterEngine
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
                             __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
-                            string domainName = accountParser.quDruZ(createdBy);
+                            string domainName = accountParser.GetDomainName(createdBy);
                             string userName = accountParser.umsqI(createdBy);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
                             {
@@ -348,7 +348,7 @@ namespace ListUpdaterEngine
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
                             __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
-                            string domainName = accountParser.quDruZ(modifiedBy);
+                            string domainName = accountParser.GetDomainName(modifiedBy);
                             string userName = accountParser.umsqI(modifiedBy);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
                             {

@@ -245,7 +245,7 @@ namespace ListUpdaterEngine
                                             {
                                                 domainsList = da.PermissionsMapping.DomainsList;
                                                 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
-                                                domainName = accountParser.quDruZ(sourceUser);
+                                                domainName = accountParser.GetDomainName(sourceUser);
                                                 accountName = accountParser.umsqI(sourceUser);
                                                 // The domain rewrite starts again from the raw
                                                 // source entry, so a user mapping found above is

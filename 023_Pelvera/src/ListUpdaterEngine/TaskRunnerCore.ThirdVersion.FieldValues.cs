@@ -144,7 +144,7 @@ namespace ListUpdaterEngine
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
                                 var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                                string domainName = accountHelper.quDruZ(value);
+                                string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
                                 {
@@ -378,7 +378,7 @@ namespace ListUpdaterEngine
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
                                 var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                                string domainName = accountHelper.quDruZ(value);
+                                string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
                                 {
@@ -800,7 +800,7 @@ namespace ListUpdaterEngine
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
                                 var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                                string domainName = accountHelper.quDruZ(value);
+                                string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
                                 {

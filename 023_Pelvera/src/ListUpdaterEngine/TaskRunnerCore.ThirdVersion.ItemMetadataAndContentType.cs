@@ -521,7 +521,7 @@ namespace ListUpdaterEngine {
                                 domainsList = this.dx.PermissionsMapping.DomainsList;
                                 mappedDomain = string.Empty;
                                 accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                                domainName = accountParser.quDruZ(value);
+                                domainName = accountParser.GetDomainName(value);
                                 userName = accountParser.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
                                 {
@@ -781,7 +781,7 @@ namespace ListUpdaterEngine {
                                 domainsList = this.dx.PermissionsMapping.DomainsList;
                                 mappedDomain = string.Empty;
                                 accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                                domainName = accountParser.quDruZ(value);
+                                domainName = accountParser.GetDomainName(value);
                                 userName = accountParser.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
                                 {

@@ -228,7 +228,7 @@ namespace ListUpdaterEngine
                                 List<MappingDomains> domainsList = dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
                                 __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca accountParser = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                                string domainName = accountParser.quDruZ(mappedValue);
+                                string domainName = accountParser.GetDomainName(mappedValue);
                                 string logonName = accountParser.umsqI(mappedValue);
                                 
                                 foreach(MappingDomains domain in domainsList)

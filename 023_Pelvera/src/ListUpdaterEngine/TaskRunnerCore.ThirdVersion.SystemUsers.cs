@@ -134,9 +134,9 @@ namespace ListUpdaterEngine {
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
                             __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                            // quDruZ and umsqI split the original name into the parts that are
+                            // GetDomainName and umsqI split the original name into the parts that are
                             // matched and rebuilt below.
-                            string actualDomainValue = objCreatedBy.quDruZ(createdByUser);
+                            string actualDomainValue = objCreatedBy.GetDomainName(createdByUser);
                             string actualUsername = objCreatedBy.umsqI(createdByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
                                 // Source may list several domains separated by commas. Each one is
@@ -270,7 +270,7 @@ namespace ListUpdaterEngine {
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
                             __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                            string actualDomainValue = objCreatedBy.quDruZ(modifiedByUser);
+                            string actualDomainValue = objCreatedBy.GetDomainName(modifiedByUser);
                             string actualUsername = objCreatedBy.umsqI(modifiedByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
                                 string[] strArray = domain.Source.Split(',');
@@ -438,7 +438,7 @@ namespace ListUpdaterEngine {
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
                             __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                            string actualDomainValue = objCreatedBy.quDruZ(createdByUser);
+                            string actualDomainValue = objCreatedBy.GetDomainName(createdByUser);
                             string actualUsername = objCreatedBy.umsqI(createdByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
                                 // Source may hold several comma-separated domains. Each is trimmed
@@ -613,7 +613,7 @@ namespace ListUpdaterEngine {
                             List<Pelvera.DocKIT.Controls.MappingDomains> lstDomainMapping = this.dx.PermissionsMapping.DomainsList;
                             string DestinationDomain = string.Empty;
                             __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca objCreatedBy = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                            string actualDomainValue = objCreatedBy.quDruZ(modifiedByUser);
+                            string actualDomainValue = objCreatedBy.GetDomainName(modifiedByUser);
                             string actualUsername = objCreatedBy.umsqI(modifiedByUser);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domain in lstDomainMapping) {
                                 // The same comma-separated, trimmed, case-insensitive domain match
