@@ -79,9 +79,9 @@ namespace App.ExportFilters
         }
 
         /// <summary>Equal.</summary>
-        public static RuleExpression xTK6ZZ(string fieldName, string fieldType, string value) { return Compare("Eq", fieldName, fieldType, value); }
+        public static RuleExpression Eq(string fieldName, string fieldType, string value) { return Compare("Eq", fieldName, fieldType, value); }
         /// <summary>Less than.</summary>
-        public static RuleExpression xufd7Z(string fieldName, string fieldType, string value) { return Compare("Lt", fieldName, fieldType, value); }
+        public static RuleExpression Lt(string fieldName, string fieldType, string value) { return Compare("Lt", fieldName, fieldType, value); }
         /// <summary>Greater than.</summary>
         public static RuleExpression xufCyZ(string fieldName, string fieldType, string value) { return Compare("Gt", fieldName, fieldType, value); }
         /// <summary>Less than or equal (upper bound of a date range).</summary>

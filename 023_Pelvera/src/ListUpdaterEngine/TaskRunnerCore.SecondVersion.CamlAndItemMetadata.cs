@@ -94,11 +94,11 @@ namespace ListUpdaterEngine
 				{
 					if (string.Equals(compareOperator, a.y.aga()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.xTK6ZZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Eq(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.agb()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.xufd7Z(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Lt(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ani()))
 					{
@@ -149,11 +149,11 @@ namespace ListUpdaterEngine
 				{
 					if (string.Equals(compareOperator, a.y.aga()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.xTK6ZZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Eq(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.agb()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.xufd7Z(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Lt(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ani()))
 					{
@@ -218,11 +218,11 @@ namespace ListUpdaterEngine
 				{
 					if (string.Equals(compareOperator, a.y.aga()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.xTK6ZZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Eq(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.agb()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.xufd7Z(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.Lt(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ani()))
 					{
@@ -269,11 +269,11 @@ namespace ListUpdaterEngine
 				{
 					if (string.Equals(compareOperator, a.y.aga()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.xTK6ZZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Eq(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.agb()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.xufd7Z(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.Lt(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ani()))
 					{
@@ -335,7 +335,7 @@ namespace ListUpdaterEngine
 			{
 				if (string.Equals(compareOperator, a.y.aga()))
 				{
-					condition = a.qrUBcZ.xTK6ZZ(fieldName, fieldType, fieldValue);
+					condition = a.qrUBcZ.Eq(fieldName, fieldType, fieldValue);
 				}
 				else if (string.Equals(compareOperator, a.y.ani()))
 				{
@@ -343,7 +343,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(compareOperator, a.y.agb()))
 				{
-					condition = a.qrUBcZ.xufd7Z(fieldName, fieldType, fieldValue);
+					condition = a.qrUBcZ.Lt(fieldName, fieldType, fieldValue);
 				}
 				else if (string.Equals(compareOperator, a.y.anj()))
 				{

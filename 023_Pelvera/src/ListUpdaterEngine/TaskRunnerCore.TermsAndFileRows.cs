@@ -340,11 +340,11 @@ namespace ListUpdaterEngine
 				{
 					if (string.Equals(fileValueSourceType, b.y.aal()))
 					{
-						result = a.j.bz(condition, a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(condition, a.qrUBcZ.Eq(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aan()))
 					{
-						result = a.j.bz(condition, a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value));
+						result = a.j.bz(condition, a.qrUBcZ.Lt(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
@@ -394,11 +394,11 @@ namespace ListUpdaterEngine
 				{
 					if (string.Equals(fileValueSourceType, b.y.aal()))
 					{
-						result = a.j.xTt9XZ(condition, a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.Eq(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aan()))
 					{
-						result = a.j.xTt9XZ(condition, a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.Lt(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
@@ -464,11 +464,11 @@ namespace ListUpdaterEngine
 				{
 					if (string.Equals(fileValueSourceType, b.y.aal()))
 					{
-						result = a.j.bz(combinedCondition, a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(combinedCondition, a.qrUBcZ.Eq(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aan()))
 					{
-						result = a.j.bz(combinedCondition, a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value));
+						result = a.j.bz(combinedCondition, a.qrUBcZ.Lt(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
@@ -515,11 +515,11 @@ namespace ListUpdaterEngine
 				{
 					if (string.Equals(fileValueSourceType, b.y.aal()))
 					{
-						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.Eq(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aan()))
 					{
-						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.Lt(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
@@ -582,7 +582,7 @@ namespace ListUpdaterEngine
 			{
 				if (string.Equals(fileValueSourceType, b.y.aal()))
 				{
-					result = a.qrUBcZ.xTK6ZZ(webUrl, managedMetadataId, value);
+					result = a.qrUBcZ.Eq(webUrl, managedMetadataId, value);
 				}
 				else if (string.Equals(fileValueSourceType, b.y.aiw()))
 				{
@@ -590,7 +590,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(fileValueSourceType, b.y.aan()))
 				{
-					result = a.qrUBcZ.xufd7Z(webUrl, managedMetadataId, value);
+					result = a.qrUBcZ.Lt(webUrl, managedMetadataId, value);
 				}
 				else if (string.Equals(fileValueSourceType, b.y.aix()))
 				{

@@ -182,7 +182,7 @@ namespace App.ExportFilters {
                     if (string.Equals(operatorText, StringTable.ReadStringAt39416Len10(), StringComparison.InvariantCultureIgnoreCase))
                     {
                         GetDateRange(DateRangeEnum.ChangedOnToday, out time, out time2);
-                        expression = RuleExpression.xTK6ZZ(fieldName, fieldType, time2.ToString(StringTable.Җ()));
+                        expression = RuleExpression.Eq(fieldName, fieldType, time2.ToString(StringTable.Җ()));
                         query = StringTable.ReadStringAt2488Len14() + expression.ToCaml() + StringTable.ReadStringAt2600Len16();
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt38738Len18(), StringComparison.InvariantCultureIgnoreCase))
@@ -190,7 +190,7 @@ namespace App.ExportFilters {
                         GetDateRange(DateRangeEnum.ChangedOnYesterday, out time, out time2);
                         // The field type is forced to the date type here, whereas the branch above
                         // passes the column's own type.
-                        expression = RuleExpression.xTK6ZZ(fieldName, StringTable.Ү(), time2.ToString(StringTable.Җ()));
+                        expression = RuleExpression.Eq(fieldName, StringTable.Ү(), time2.ToString(StringTable.Җ()));
                         query = StringTable.ReadStringAt2488Len14() + expression.ToCaml() + StringTable.ReadStringAt2600Len16();
                     }
                     else if (operatorText.Contains(StringTable.ReadStringAt43390Len70()))
@@ -243,11 +243,11 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.xTK6ZZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.xufd7Z(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
@@ -323,11 +323,11 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.xTK6ZZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.xufd7Z(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
@@ -418,11 +418,11 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.xTK6ZZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.xufd7Z(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
@@ -496,11 +496,11 @@ namespace App.ExportFilters {
                 {
                     if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.xTK6ZZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Eq(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.xufd7Z(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.Lt(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
@@ -632,7 +632,7 @@ namespace App.ExportFilters {
             {
                 if (string.Equals(operatorText, StringTable.ReadStringAt968Len2()))
                 {
-                    expression = RuleExpression.xTK6ZZ(fieldName, fieldType, fieldValue);
+                    expression = RuleExpression.Eq(fieldName, fieldType, fieldValue);
                 }
                 else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                 {
@@ -640,7 +640,7 @@ namespace App.ExportFilters {
                 }
                 else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                 {
-                    expression = RuleExpression.xufd7Z(fieldName, fieldType, fieldValue);
+                    expression = RuleExpression.Lt(fieldName, fieldType, fieldValue);
                 }
                 else if (string.Equals(operatorText, StringTable.і()))
                 {
