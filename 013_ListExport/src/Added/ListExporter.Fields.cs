@@ -274,7 +274,7 @@ namespace ListExport
         private string listTitle;
         private string locationUrl;
         private bool logFileRow;
-        private string lYCbiZ;
+        private string writtenFileName;
         private List<string> M4gJ8;
         private string MB3y8Z;
         private bool metadataEnabled;

@@ -253,7 +253,7 @@ namespace ListExport
 
                             if (drDtpZ != null)
                             {
-                                lYCbiZ = "";
+                                writtenFileName = "";
                                 ef = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
                                 M4gJ8 = new List<string>();
 
@@ -1062,7 +1062,7 @@ namespace ListExport
                     bool blnComplete = true;
                     try
                     {
-                        lYCbiZ = "";
+                        writtenFileName = "";
                         ef = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
                         M4gJ8 = new List<string>();
 

@@ -625,7 +625,7 @@ namespace ListExport
                             drDtpZ = list;
                             if (drDtpZ != null)
                             {
-                                lYCbiZ = "";
+                                writtenFileName = "";
                                 ViewList = new System.Collections.Generic.List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
                                 M4gJ8 = new System.Collections.Generic.List<string>();
                                 // appendCustomCamlQuery is changed inside this loop, so the result

@@ -261,7 +261,7 @@ namespace Pelvera.SPListX.Exporting
             kx = "";
             lf = "";
             OOkLy = 1;
-            lYCbiZ = "";
+            writtenFileName = "";
             li = new List<ListViewInformation>();
             M4gJ8 = new List<string>();
             // la is the start time written at the front of each log line for this list.
@@ -612,14 +612,14 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
-                    ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, lYCbiZ, li, SYKVk,
+                    ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
                         lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
-                    ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, lYCbiZ, li, SYKVk,
+                    ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
                         lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky};
                 }
                 S7Jev.AcceptChanges();

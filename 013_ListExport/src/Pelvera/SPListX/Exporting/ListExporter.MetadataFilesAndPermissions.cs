@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting
                                                 }
                                             }
                                         }
-                                        lYCbiZ = A8vZiZ.FileName;
+                                        writtenFileName = A8vZiZ.FileName;
                                         listViewInformation.AvailableColumns = metadataColumns;
                                         listViewInformation.MetadataPath = A8vZiZ.FileName;
                                         listViewInformation.ViewName = viewName ?? string.Empty;
@@ -712,7 +712,7 @@ namespace Pelvera.SPListX.Exporting
                                                 }
                                             }
                                         }
-                                        lYCbiZ = A8vZiZ.FileName;
+                                        writtenFileName = A8vZiZ.FileName;
                                         // This overload resets the list of view information
                                         // instead of adding to it, so earlier entries are
                                         // discarded.

@@ -177,7 +177,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
                             }
-                            this.lYCbiZ = this.A8vZiZ.FileName;
+                            this.writtenFileName = this.A8vZiZ.FileName;
                             this.en = new List<Model.ListViewInformation>();
                             this.ez++;
                             this.gl = this.ds;

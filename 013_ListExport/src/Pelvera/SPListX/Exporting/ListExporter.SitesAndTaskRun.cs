@@ -60,7 +60,7 @@ namespace Pelvera.SPListX.Exporting
                             drDtpZ = listInfo;
                             if (drDtpZ != null)
                             {
-                                lYCbiZ = string.Empty;
+                                writtenFileName = string.Empty;
                                 li = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
                                 M4gJ8 = new List<string>();
                                 // Runs only when metadata rules exist but the matching filter
@@ -643,7 +643,7 @@ namespace Pelvera.SPListX.Exporting
                     bool isClosed = true;
                     try
                     {
-                        lYCbiZ = "";
+                        writtenFileName = "";
                         li = new List<ListViewInformation>();
                         M4gJ8 = new List<string>();
                         A8vZiZ.Close();

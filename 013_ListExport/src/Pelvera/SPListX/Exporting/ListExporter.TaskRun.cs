@@ -339,7 +339,7 @@ namespace Pelvera.SPListX.Exporting
                     bool isExceptionOccurred = true;
                     try
                     {
-                        lYCbiZ = "";
+                        writtenFileName = "";
                         en = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
                         M4gJ8 = new List<string>();
                         A8vZiZ.Close();
@@ -838,7 +838,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
                             }
-                            lYCbiZ = A8vZiZ.FileName;
+                            writtenFileName = A8vZiZ.FileName;
 
                             listViewInformation.AvailableColumns = availableColumnsList;
                             listViewInformation.MetadataPath = A8vZiZ.FileName;
