@@ -168,7 +168,7 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.FHnhGZ = info.KsvQaZ().__n35486bd99d56c30be7b46863();
+				this.webUrl = info.KsvQaZ().__n35486bd99d56c30be7b46863();
 				this.PqdTaZ = info.xmaZdZ().__n75d6f53eed260574c386292f();
 				this.index = absoluteIndex;
 				// Records CompletedSize when the request is built, before OnCollect can reset it
@@ -236,7 +236,7 @@ namespace DocumentImport
 		
 			public string Url
 			{
-				get { return FHnhGZ; }
+				get { return webUrl; }
 			}
 			
 			public void OnCollect(TaskModels.__nac89c6f4c3baaaebcfa10cd7 serverResult)
@@ -348,7 +348,7 @@ namespace DocumentImport
 				this.info = info;
 				this.option = option;
 				this.relativeUrl = info.__n67ac09b0dd1dbc46bcbe3dee();
-				this.FHnhGZ = info.KsvQaZ().__n35486bd99d56c30be7b46863();
+				this.webUrl = info.KsvQaZ().__n35486bd99d56c30be7b46863();
 				this.PqdTaZ = info.xmaZdZ().__n75d6f53eed260574c386292f();
 				this.subItemIndex = index;
 				this.blockStartIndex = this.task.CompletedSize;
@@ -409,7 +409,7 @@ namespace DocumentImport
 		
 			public string Url
 			{
-				get { return FHnhGZ; }
+				get { return webUrl; }
 			}
 			
 			public int ItemCount

@@ -13,7 +13,7 @@ namespace a {
                 vj = task;
                 SWwCbZ = folder;
                 vh = targetFolder;
-                FHnhGZ = folder.ParentWeb.Url;
+                webUrl = folder.ParentWeb.Url;
                 vb = relativeUrl;
                 vc = targetFolder.FolderUrl;
                 PqdTaZ = folder.ContainingList.ID;
@@ -122,7 +122,7 @@ namespace a {
             
             public string Url {
                 get {
-                    return FHnhGZ;
+                    return webUrl;
                 }
             }
             public int Sequence {

@@ -33,7 +33,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 mj = collector;
                 
-                FHnhGZ = url;
+                webUrl = url;
                 mh = relativeUrl;
                 mi = viewFilesBasePath;
                                 
@@ -301,7 +301,7 @@ namespace Pelvera.SPListX.Exporting
             #region dgJFgZ interface members
             String dgJFgZ.Url
             {
-                get { return FHnhGZ; }
+                get { return webUrl; }
             }
             #endregion
 
@@ -414,7 +414,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 mr = collector;
                 
-                FHnhGZ = url;
+                webUrl = url;
                 mp = relativeUrl;
                 mq = webRelativeUrl;
                                 
@@ -644,7 +644,7 @@ namespace Pelvera.SPListX.Exporting
             #region dgJFgZ interface members
             public String Url
             {
-                get { return FHnhGZ; }
+                get { return webUrl; }
             }
             #endregion
 
@@ -757,7 +757,7 @@ namespace Pelvera.SPListX.Exporting
             internal l(ListExporter collectorObject, String url, TT5nA searchQuery, SearchServiceType searchServiceType)
             {                
                 mz = collectorObject;
-                FHnhGZ = url;                
+                webUrl = url;                
                 my = searchQuery;
                 Cpxj9 = searchServiceType;
 
@@ -819,7 +819,7 @@ namespace Pelvera.SPListX.Exporting
             
             public String Url
             {
-                get { return FHnhGZ; }
+                get { return webUrl; }
             }
             #endregion
         }
@@ -881,7 +881,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 ne = collector;
                 
-                FHnhGZ = url;
+                webUrl = url;
                 nc = relativeUrl;
                 nd = viewFilesBasePath;
                                 
@@ -1107,7 +1107,7 @@ namespace Pelvera.SPListX.Exporting
             #region dgJFgZ interface members
             public String Url
             {
-                get { return FHnhGZ; }
+                get { return webUrl; }
             }
             #endregion
 

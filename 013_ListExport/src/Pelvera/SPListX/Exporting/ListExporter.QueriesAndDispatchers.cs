@@ -612,7 +612,7 @@ namespace Pelvera.SPListX.Exporting
                         Pelvera.SharePoint.Remoting.Search.SearchServiceType serviceType)
             {
                 ud = core;
-                FHnhGZ = url;
+                webUrl = url;
 
                 uc = query;
                 Cpxj9 = serviceType;
@@ -711,7 +711,7 @@ namespace Pelvera.SPListX.Exporting
             /// <value> The URL.</value>
             public string Url
             {
-                get { return FHnhGZ; }
+                get { return webUrl; }
             }
         }
 
