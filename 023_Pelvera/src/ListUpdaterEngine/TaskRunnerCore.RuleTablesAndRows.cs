@@ -18,7 +18,7 @@ namespace ListUpdaterEngine
         {
             try
             {
-                // The two flags are read once here, and R18Bs, kp, kq and pjszUZ all do nothing
+                // The two flags are read once here, and R18Bs, kp, kq and FillRuleRow all do nothing
                 // unless at least one of them is set.
                 fy = gn.UpdateRuleSettings.ApplyImportCondition;
                 ZISES = gn.DeleteRuleSettings.ApplyImportCondition;
@@ -253,7 +253,7 @@ namespace ListUpdaterEngine
 
                                 if (!XDP31.Columns.Contains(code.d6vDpZ() + b.y.ask()))
                                 {
-                                    // Columns of type asl are stored as double, so kq and pjszUZ
+                                    // Columns of type asl are stored as double, so kq and FillRuleRow
                                     // keep the fractional part of source values.
                                     XDP31.Columns.Add(new DataColumn
                                                    (code.d6vDpZ() + b.y.ask(),
@@ -659,7 +659,7 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Fills the built-in columns of the pending row for one item. It can run before or after
-        /// R18Bs, kq or pjszUZ, because each of them creates the row only if it is missing.
+        /// R18Bs, kq or FillRuleRow, because each of them creates the row only if it is missing.
         /// </summary>
         private void kp(DateTime created, DateTime modified, double size, string modBy, string appBy,
             string Status, string FileRef, string FileName, string ListGroup, string libName, string SiteUrl, bool isAdd)
@@ -730,7 +730,7 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Fills the suffixed import columns from the source record, converting each value to its
-        /// column type. pjszUZ is the same logic for a live row, with an added null check.
+        /// column type. FillRuleRow is the same logic for a live row, with an added null check.
         /// </summary>
         private void kq(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a sqlColumn)
         {
@@ -832,7 +832,7 @@ namespace ListUpdaterEngine
             #endregion Fill Row
         }
 
-        private void pjszUZ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b liveRow)
+        private void FillRuleRow(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b liveRow)
         {
             DateTime dtVal = DateTime.MinValue;
 

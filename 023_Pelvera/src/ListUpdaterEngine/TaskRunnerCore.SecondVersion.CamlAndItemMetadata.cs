@@ -519,7 +519,7 @@ namespace ListUpdaterEngine
 					this.R18Bs(this.en);
 				}
 				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
-				this.pjszUZ(item);
+				this.FillRuleRow(item);
 			}
 			else if (this.ZLQ3L == a.y.ώ() || this.ZLQ3L == a.y.Э())
 			{
@@ -529,7 +529,7 @@ namespace ListUpdaterEngine
 					this.en = rows[0];
 				}
 				this.hq(this.YU5yFZ, this.dl, this.dk, this.ec, this.ed, this.ea, this.y0wycZ, this.BP2AZ, this.PjDBl, this.listTemplateId, this.listBaseType, false);
-				this.pjszUZ(item);
+				this.FillRuleRow(item);
 			}
 			// Delete actions skip every metadata step; only the file properties gathered above
 			// apply to them.

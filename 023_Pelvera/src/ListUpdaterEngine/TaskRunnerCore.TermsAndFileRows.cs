@@ -767,7 +767,7 @@ namespace ListUpdaterEngine
 					R18Bs(it);
 				}
 				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
-				pjszUZ(spFile);
+				FillRuleRow(spFile);
 			}
 
 			else if (ZLQ3L == b.y.Ћ() || ZLQ3L == b.y.aiq())
@@ -778,7 +778,7 @@ namespace ListUpdaterEngine
 					it = rows[0];
 				}
 				kp(YU5yFZ, hp, ho, ig, ih, id, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
-				pjszUZ(spFile);
+				FillRuleRow(spFile);
 			}
 
 			// Delete actions skip all metadata updates. Only the file's properties are loaded

@@ -288,7 +288,7 @@ namespace ListUpdaterEngine
                     R18Bs(fe);
                 }
                 lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
-                pjszUZ(item);
+                FillRuleRow(item);
             }
             else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
             {
@@ -298,7 +298,7 @@ namespace ListUpdaterEngine
                     fe = rows[0];
                 }
                 lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
-                pjszUZ(item);
+                FillRuleRow(item);
             }
 
             if (gc == ItemActionOptions.Delete)

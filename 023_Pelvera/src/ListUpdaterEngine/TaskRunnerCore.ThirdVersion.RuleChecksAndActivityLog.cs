@@ -18,7 +18,7 @@ namespace ListUpdaterEngine
         /// <summary>
         /// Copies the field values of the item into the row used for rule evaluation
         /// </summary>
-        private void pjszUZ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b e)
+        private void FillRuleRow(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b e)
         {
             // Parsed date value; it stays DateTime.MinValue until a date field parses.
             DateTime tempDate = DateTime.MinValue;
@@ -1021,7 +1021,7 @@ namespace ListUpdaterEngine
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in e.__nec6e1c77fb34b500939e1aa0())
                     {
                         // Only fields that pass q4CKF() are recorded as library columns, which is
-                        // the same filter pjszUZ uses.
+                        // the same filter FillRuleRow uses.
                         if (field.q4CKF())
                         {
                             gu.AddLibraryColumnRow(librowItem, field.ytPx1Z(), field.__nb0abfb095c5eae6afe17cf63(), true, field.__nebf296fcac8fda7c76028b0c());

@@ -368,7 +368,7 @@ namespace Pelvera.SPListX.Exporting
         /// Same conversion as for list items, but it reads from the file and takes lookup values
         /// from the file's XML element.
         /// </summary>
-        private void pjszUZ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file)
+        private void FillRuleRow(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b file)
         {
             System.DateTime parsedDate = System.DateTime.MinValue;
             string columnName = string.Empty;
@@ -651,7 +651,7 @@ namespace Pelvera.SPListX.Exporting
                         pXiaR(file);
                         string error = string.Empty;
                         nr(WHr13Z, gr, jc, gq, gv, y0wycZ, hc, hb, PjDBl, BP2AZ, listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, file.__nb51a80b70327edd44be69cbd().ToString());
-                        pjszUZ(file);
+                        FillRuleRow(file);
                         var result = nt(out error, hg, hj);
                         if (result == MetadataRuleValidationResult.Satisfied && hw.ItemRuleSettings.ExportIfRuleSatisfied)
                         {
