@@ -246,7 +246,7 @@ Namespace c
     Public Class BrowseDialog
         Inherits System.Windows.Forms.Form
 
-        Public ReadOnly TIggeZ As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
+        Public ReadOnly SiteTree As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
         Public ReadOnly dwz As New ListView With {.Dock = DockStyle.Fill, .View = View.List}
         Public ReadOnly dxz As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 20}
         Public ReadOnly dxe As New TabControl With {.Dock = DockStyle.Bottom, .Height = 26}
@@ -262,9 +262,9 @@ Namespace c
 
         Public Sub New()
             Dim split As New SplitContainer With {.Dock = DockStyle.Fill}
-            split.Panel1.Controls.Add(TIggeZ)
+            split.Panel1.Controls.Add(SiteTree)
             split.Panel2.Controls.Add(dwz)
-            AddHandler TIggeZ.AfterSelect, AddressOf TIggeZ_AfterSelect
+            AddHandler SiteTree.AfterSelect, AddressOf TIggeZ_AfterSelect
             dxe.TabPages.Add(New TabPage(MessageText.bvy))
             dxe.TabPages.Add(New TabPage(MessageText.bwa))
             Dim okButton As New Button With {.Text = NameOf(DialogResult.OK), .DialogResult = DialogResult.OK}
@@ -281,9 +281,9 @@ Namespace c
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
             dxe.SelectedIndex = If(dyt, 0, 1)
-            If s3WBlZ Then TIggeZ.Nodes.Clear()
-            If TIggeZ.Nodes.Count = 0 AndAlso dyp IsNot Nothing Then
-                Dim root As TreeNode = TIggeZ.Nodes.Add(dyp.SiteWeb.Url)
+            If s3WBlZ Then SiteTree.Nodes.Clear()
+            If SiteTree.Nodes.Count = 0 AndAlso dyp IsNot Nothing Then
+                Dim root As TreeNode = SiteTree.Nodes.Add(dyp.SiteWeb.Url)
                 root.Tag = dyp.SiteWeb.Url
                 For Each list As SPList In dyp.SiteWeb.Lists
                     If list.Hidden Then Continue For
@@ -293,10 +293,10 @@ Namespace c
             End If
             dxz.Text = If(dyp Is Nothing, String.Empty, dyp.SiteWeb.Url)
             ' The object the page found at its address is chosen again.
-            If dyv = RemoteObjectType.List AndAlso TypeOf SPBD7 Is RemoteListItem AndAlso TIggeZ.Nodes.Count > 0 Then
+            If dyv = RemoteObjectType.List AndAlso TypeOf SPBD7 Is RemoteListItem AndAlso SiteTree.Nodes.Count > 0 Then
                 Dim listUrl As String = dyp.ListUrl(DirectCast(SPBD7, RemoteListItem).List)
-                For Each node As TreeNode In TIggeZ.Nodes(0).Nodes
-                    If String.Equals(CStr(node.Tag), listUrl, StringComparison.OrdinalIgnoreCase) Then TIggeZ.SelectedNode = node
+                For Each node As TreeNode In SiteTree.Nodes(0).Nodes
+                    If String.Equals(CStr(node.Tag), listUrl, StringComparison.OrdinalIgnoreCase) Then SiteTree.SelectedNode = node
                 Next
             End If
         End Sub
@@ -313,10 +313,10 @@ Namespace c
 
         Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
             If DialogResult = DialogResult.OK Then
-                If TIggeZ.SelectedNode Is Nothing OrElse dyp Is Nothing Then
+                If SiteTree.SelectedNode Is Nothing OrElse dyp Is Nothing Then
                     e.Cancel = True
                 Else
-                    Yij0oZ.DestinationSite.TargetLibraryUrl = CStr(TIggeZ.SelectedNode.Tag)
+                    Yij0oZ.DestinationSite.TargetLibraryUrl = CStr(SiteTree.SelectedNode.Tag)
                     dyr = dyp.__n35486bd99d56c30be7b46863()
                 End If
             End If

@@ -308,7 +308,7 @@ Public Class DestinationSitePage
                 End If
             End If
             Me.Refresh()
-            Me.browseDialog.TIggeZ.Nodes.Clear()
+            Me.browseDialog.SiteTree.Nodes.Clear()
             Me.browseDialog.dwz.Items.Clear()
             Me.browseDialog.dxz.Text = MessageText.bwe
             ' This reads connectError and remoteSite right after StartTask, so it relies on the
@@ -608,7 +608,7 @@ Public Class DestinationSitePage
                 Dim urlEdit As String = Me.UrlTextBox.Text
                 Me.NormalizeUrl(urlEdit)
                 '
-                Me.browseDialog.TIggeZ.Nodes.Clear()
+                Me.browseDialog.SiteTree.Nodes.Clear()
                 Me.browseDialog.dwz.Items.Clear()
                 Me.browseDialog.dxz.Text = MessageText.bwe
             End If
