@@ -83,11 +83,11 @@ namespace ListUpdaterEngine
                         if (ga != string.Empty)
                         {
                             DataRow[] rows;
-                            // qyHdm picks the alternate expression xG2kgZ, but both choices still
+                            // qyHdm picks the alternate expression rowFilter, but both choices still
                             // depend on ga being non-empty.
                             if (qyHdm)
                             {
-                                rows = XDP31.Select(xG2kgZ);
+                                rows = XDP31.Select(rowFilter);
                             }
                             else
                             {

@@ -541,7 +541,7 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Called before each item is processed. It discards the pending row, empties the table,
-        /// and resets the working filter xG2kgZ to the template ga. This keeps date values
+        /// and resets the working filter rowFilter to the template ga. This keeps date values
         /// substituted for the previous item out of the next one.
         /// </summary>
         private void pXiaR()
@@ -552,7 +552,7 @@ namespace ListUpdaterEngine
                 // The row is dropped so that the next fill method creates a new one with NewRow.
                 if (qFzLeZ != null) { qFzLeZ.Delete(); qFzLeZ = null; }
                 if (XDP31 != null) { XDP31.Rows.Clear(); }
-                xG2kgZ = ga;
+                rowFilter = ga;
             }
             catch (Exception er)
             {
@@ -615,7 +615,7 @@ namespace ListUpdaterEngine
                             er.Message);
                     }
                 }
-                xG2kgZ = tempInternalrule;
+                rowFilter = tempInternalrule;
             }
             catch (Exception er)
             {

@@ -214,11 +214,11 @@ namespace ListUpdaterEngine
                         if (gg != string.Empty)
                         {
                             DataRow[] drs;
-                            // When qyHdm is set, the expression in xG2kgZ is evaluated instead.
+                            // When qyHdm is set, the expression in rowFilter is evaluated instead.
                             // The guard above still checks only gg.
                             if (qyHdm)
                             {
-                                drs = XDP31.Select(xG2kgZ);
+                                drs = XDP31.Select(rowFilter);
                             }
                             else
                             {

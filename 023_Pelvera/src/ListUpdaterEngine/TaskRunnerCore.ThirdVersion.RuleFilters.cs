@@ -496,9 +496,9 @@ namespace ListUpdaterEngine
                 {
                     this.XDP31.Rows.Clear();
                 }
-                // Date placeholders are replaced in xG2kgZ. Resetting it to gg keeps the values of
+                // Date placeholders are replaced in rowFilter. Resetting it to gg keeps the values of
                 // one item out of the next.
-                this.xG2kgZ = this.gg;
+                this.rowFilter = this.gg;
             }
             catch (Exception ex)
             {
@@ -561,7 +561,7 @@ namespace ListUpdaterEngine
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(u.ut(), u.yv(), ex.Message);
                     }
                 }
-                this.xG2kgZ = expression;
+                this.rowFilter = expression;
             }
             catch (Exception ex)
             {
