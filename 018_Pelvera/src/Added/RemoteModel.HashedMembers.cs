@@ -50,7 +50,7 @@ namespace Pelvera.XPlica.Exporting
         public static bool __n1c5b1d8e326d96069b1abf1a(this IXPlicaList list) => list.List.EnableMinorVersion;
 
         // The field: the value in the form the field stores it (032's GetCompiledValue); returns the warning text, empty when it fits.
-        public static string BAdatZ(this ListField field, string value, ref string compiledValue, ref string compiledText, bool flag)
+        public static string GetCompiledValue(this ListField field, string value, ref string compiledValue, ref string compiledText, bool flag)
             => field.Field.GetCompiledValue(value, ref compiledValue, ref compiledText);
 
         // The field's value for a column default (.CreateSiteAndFolders: the compiled value and its RPC text) and a value of an old

@@ -523,7 +523,7 @@ namespace ListUpdaterEngine
 							e.N3MyoZ(h.d6vDpZ());
 						}
 					}
-					result = h.BAdatZ(@as, ref by, ref text, false);
+					result = h.GetCompiledValue(@as, ref by, ref text, false);
 					e.__n0dbb4f2970696647f5a04bd4(h.d6vDpZ(), by);
 				}
 			}

@@ -333,11 +333,11 @@ namespace ListUpdaterEngine
 							// is returned.
 							if (gu.xRXJGZ.StartsWith(b.y.adr(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								gs.bbi.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+								gs.bbi.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 
 								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.d6vDpZ(), fieldValue);
 
-								gs.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+								gs.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldValue, ref fieldText, false);
 
 								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.d6vDpZ(), fieldValue);
 								break;

@@ -608,7 +608,7 @@ namespace ListUpdaterEngine
                                     e.__na8e3d726f580eb7071e9ef5a(column.d6vDpZ(), System.DateTimeKind.Local);
                                 }
                             }
-                            result = column.BAdatZ(value, ref importedColumnType, ref columnTypeText, false);
+                            result = column.GetCompiledValue(value, ref importedColumnType, ref columnTypeText, false);
                             e.__n0dbb4f2970696647f5a04bd4(column.d6vDpZ(), importedColumnType);
                         }
                     }

@@ -602,11 +602,11 @@ namespace ListUpdaterEngine
                                 // an error instead of looking further.
                                 if (this.gs.xRXJGZ.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    gq.ayd.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
-                                    // Folders write secondValue from each BAdatZ split, while
+                                    gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
+                                    // Folders write secondValue from each GetCompiledValue split, while
                                     // files write firstValue.
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.d6vDpZ(), secondValue);
-                                    gq.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
+                                    gq.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.d6vDpZ(), secondValue);
                                     break;
                                 }
@@ -627,9 +627,9 @@ namespace ListUpdaterEngine
                                 this.gs = contentType;
                                 if (!this.gs.xRXJGZ.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    gq.ayd.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
+                                    gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.d6vDpZ(), firstValue);
-                                    gq.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
+                                    gq.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.d6vDpZ(), firstValue);
                                     break;
                                 }

@@ -508,9 +508,9 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        // BAdatZ fills both outputValue, which is used for reporting, and
+                        // GetCompiledValue fills both outputValue, which is used for reporting, and
                         // fieldValue, which is stored.
-                        error = field.BAdatZ(value, ref outputValue, ref fieldValue);
+                        error = field.GetCompiledValue(value, ref outputValue, ref fieldValue);
 
                     }
                     // The value is stored under the field's d6vDpZ name, so that name must be the
@@ -561,7 +561,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        error = field.BAdatZ(value, ref outputValue, ref fieldValue);
+                        error = field.GetCompiledValue(value, ref outputValue, ref fieldValue);
 
                     }
                     item.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), fieldValue);
@@ -611,7 +611,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        error = field.BAdatZ(value, ref outputValue, ref fieldValue);
+                        error = field.GetCompiledValue(value, ref outputValue, ref fieldValue);
 
                     }
 

@@ -943,9 +943,9 @@ namespace ListUpdaterEngine {
                             // matching name with that prefix gives the aiq message instead.
                             if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                             {
-                                this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
                                 document.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
-                                this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                this.fp.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldName, ref fieldValue);
                                 document.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
                                 break;
                             }
@@ -991,9 +991,9 @@ namespace ListUpdaterEngine {
                                 this.fw = contentType;
                                 if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                                 {
-                                    this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                    this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
                                     file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
-                                    this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                    this.fp.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldName, ref fieldValue);
                                     file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
                                     break;
                                 }
@@ -1011,9 +1011,9 @@ namespace ListUpdaterEngine {
                                 this.fw = contentType;
                                 if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == false))
                                 {
-                                    this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                    this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
                                     file.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
-                                    this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                    this.fp.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldName, ref fieldValue);
                                     file.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
                                     break;
                                 }
@@ -1057,9 +1057,9 @@ namespace ListUpdaterEngine {
                             this.fw = contentType;
                             if ((this.fw.xRXJGZ.StartsWith(u.aij(), System.StringComparison.InvariantCultureIgnoreCase) == true))
                             {
-                                this.fp.awa.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
+                                this.fp.awa.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldName, ref fieldValue);
                                 item.__n0dbb4f2970696647f5a04bd4(this.fp.awa.d6vDpZ(), fieldValue);
-                                this.fp.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldName, ref fieldValue);
+                                this.fp.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldName, ref fieldValue);
                                 item.__n0dbb4f2970696647f5a04bd4(this.fp.BtwH3Z.d6vDpZ(), fieldValue);
                                 break;
                             }

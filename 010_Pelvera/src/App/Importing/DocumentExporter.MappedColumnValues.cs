@@ -201,7 +201,7 @@ namespace App.Importing
 							{
 								file.__na8e3d726f580eb7071e9ef5a(currentField.d6vDpZ(), System.DateTimeKind.Local);
 							}
-							result = currentField.BAdatZ(currentValue, ref message, ref storedValue, false);
+							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
 							file.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), storedValue);
 						}
 					}
@@ -250,7 +250,7 @@ namespace App.Importing
 							{
 								contentItem.__na8e3d726f580eb7071e9ef5a(currentField.d6vDpZ(), System.DateTimeKind.Local);
 							}
-							result = currentField.BAdatZ(currentValue, ref message, ref storedValue, false);
+							result = currentField.GetCompiledValue(currentValue, ref message, ref storedValue, false);
 							contentItem.__n0dbb4f2970696647f5a04bd4(currentField.d6vDpZ(), storedValue);
 						}
 					}
@@ -571,7 +571,7 @@ namespace App.Importing
 							if (!candidate.xRXJGZ.StartsWith(ImportMessages.bpf(), StringComparison.InvariantCultureIgnoreCase))
 							{
 								contentType = candidate;
-								currentTargetField.BAdatZ(contentType.xRXJGZ, ref name, ref resolvedValue, false);
+								currentTargetField.GetCompiledValue(contentType.xRXJGZ, ref name, ref resolvedValue, false);
 								file.__n0dbb4f2970696647f5a04bd4(currentTargetField.d6vDpZ(), resolvedValue);
 							}
 							else
@@ -599,9 +599,9 @@ namespace App.Importing
 								// Items write two fields: the source field gets the matched
 								// display name and the target field its id; name and resolvedValue
 								// are reused as scratch refs between the two calls.
-								currentSourceField.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref name, ref resolvedValue, false);
+								currentSourceField.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref name, ref resolvedValue, false);
 								contentItem.__n0dbb4f2970696647f5a04bd4(currentSourceField.d6vDpZ(), resolvedValue);
-								currentTargetField.BAdatZ(contentType.xRXJGZ, ref name, ref resolvedValue, false);
+								currentTargetField.GetCompiledValue(contentType.xRXJGZ, ref name, ref resolvedValue, false);
 								contentItem.__n0dbb4f2970696647f5a04bd4(currentTargetField.d6vDpZ(), resolvedValue);
 							}
 							else

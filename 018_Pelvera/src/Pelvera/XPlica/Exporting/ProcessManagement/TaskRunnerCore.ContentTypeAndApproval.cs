@@ -291,9 +291,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 						// prefix. The folder overload requires the opposite.
 						if (!_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
-							_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+							_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-							_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
 							file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
 						}
 						else
@@ -368,9 +368,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
 									if (!_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
-										_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-										_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
 										file.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
 									}
 									else
@@ -412,9 +412,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
 					if (_destinationContentType != null)
 					{
-						_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+						_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-						_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+						_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
 						item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
 					}
 					if (_destinationContentType == null)
@@ -469,9 +469,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
 									if (!_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
-										_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-										_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
 										item.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
 									}
 									else
@@ -515,9 +515,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 					{
 						if (_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 						{
-							_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+							_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-							_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+							_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
 							targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
 						}
 						else
@@ -577,9 +577,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 									_destinationContentType = _destinationList.__n1d8bd7d07fbeb69987a04b90(contentTypeName.Trim());
 									if (_destinationContentType.xRXJGZ.StartsWith(ResourceStrings.bee(), StringComparison.InvariantCultureIgnoreCase))
 									{
-										_listCache.ContentTypeField.BAdatZ(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+										_listCache.ContentTypeField.GetCompiledValue(_destinationContentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeField.d6vDpZ(), fieldText);
-										_listCache.ContentTypeIDField.BAdatZ(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+										_listCache.ContentTypeIDField.GetCompiledValue(_destinationContentType.xRXJGZ, ref fieldValue, ref fieldText, false);
 										targetFolder.__n0dbb4f2970696647f5a04bd4(_listCache.ContentTypeIDField.d6vDpZ(), fieldText);
 									}
 									else

@@ -877,7 +877,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         {
                             // Errors are caught and returned as the message, so callers see them
                             // in the summary instead of as exceptions.
-                            message = field.BAdatZ(value, ref assignedValue, ref storedValue);
+                            message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                         }
                         file.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), storedValue);
                     }
@@ -930,7 +930,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     else
                     {
-                        message = field.BAdatZ(value, ref assignedValue, ref storedValue);
+                        message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                     }
 
                     // The stored form is written only when dv reports 1; otherwise the assigned
@@ -1038,7 +1038,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     else
                     {
-                        message = field.BAdatZ(value, ref assignedValue, ref storedValue);
+                        message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                     }
                     if (setValue)
                         listItem.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), assignedValue);
