@@ -725,11 +725,11 @@ namespace ListUpdaterEngine
 						}
 					}
 				}
-				// B0GnYZ is called with en even when no row was found, so en may be null here. The
+				// BuildMappedValues is called with en even when no row was found, so en may be null here. The
 				// second mapped-column step, by contrast, requires de and en.
 				if (hasFirstTypeColumn)
 				{
-					mappedColumnsResult = this.B0GnYZ(item, this.en, out this.dd, false);
+					mappedColumnsResult = this.BuildMappedValues(item, this.en, out this.dd, false);
 					this.LzuhVZ = this.jv(this.LzuhVZ, mappedColumnsResult);
 					this.ubryP = (this.ubryP || this.LzuhVZ != string.Empty);
 				}

@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         /// messages, or an empty string when there are none or the whole pass fails. The row
         /// argument is not read here; each value comes from the mapping's source name passed to ii.
         /// </summary>
-        private string B0GnYZ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string BuildMappedValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;

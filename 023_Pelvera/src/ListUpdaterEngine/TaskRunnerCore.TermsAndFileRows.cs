@@ -999,7 +999,7 @@ namespace ListUpdaterEngine
 				}
 				if (bolManagedMetadataValueMappings == true)
 				{
-					managedMetadataResult = B0GnYZ(spFile, it, out hh, false);
+					managedMetadataResult = BuildMappedValues(spFile, it, out hh, false);
 					LzuhVZ = lf(LzuhVZ, managedMetadataResult);
 					ubryP = ubryP || LzuhVZ != string.Empty;
 				}

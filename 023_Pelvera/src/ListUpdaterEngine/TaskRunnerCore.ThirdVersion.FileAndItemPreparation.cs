@@ -216,7 +216,7 @@ namespace ListUpdaterEngine
                 foreach (MappingColumns column in dv.ColumnMapping.Columns)
                 {
                     // The type match ignores case. Finding one column of this type is enough to
-                    // run B0GnYZ over the whole mapping.
+                    // run BuildMappedValues over the whole mapping.
                     if (string.Equals(column.type, u.acr(), StringComparison.InvariantCultureIgnoreCase))
                     {
                         hasMappedColumns = true;
@@ -227,14 +227,14 @@ namespace ListUpdaterEngine
 
             if (hasMappedColumns)
             {
-                // sourceRow stays null when no row matched, so B0GnYZ must accept a null row. The
+                // sourceRow stays null when no row matched, so BuildMappedValues must accept a null row. The
                 // result is appended, unlike the PZzPXZ result above.
                 DataRow sourceRow = null;
                 if (eb && fe != null)
                 {
                     sourceRow = rows[0];
                 }
-                LzuhVZ += B0GnYZ(file, sourceRow, out ea);
+                LzuhVZ += BuildMappedValues(file, sourceRow, out ea);
                 ubryP = ubryP || LzuhVZ != string.Empty;
             }
 
@@ -449,8 +449,8 @@ namespace ListUpdaterEngine
 
             if (hasMappedColumns)
             {
-                // fe may be null when no row matched. B0GnYZ receives it as it is.
-                mappedResult = B0GnYZ(item, fe, out ea, false);
+                // fe may be null when no row matched. BuildMappedValues receives it as it is.
+                mappedResult = BuildMappedValues(item, fe, out ea, false);
                 LzuhVZ = kp(LzuhVZ, mappedResult);
                 ubryP = ubryP || LzuhVZ != string.Empty;
             }

@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         /// than from the row, and returns the collected messages, or an empty string when there are
         /// none. Errors per column are logged and skipped, so one bad column never stops the rest.
         /// </summary>
-        private string B0GnYZ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
+        private string BuildMappedValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b target, DataRow row, out bool hasError, bool useAlternateColumns)
         {
             StringBuilder messages = new StringBuilder(); hasError = false;
             
@@ -117,7 +117,7 @@ namespace ListUpdaterEngine
         }
         
         /// <summary>
-        /// Like B0GnYZ, but the value comes from the row through ku. When jn cannot resolve it, the
+        /// Like BuildMappedValues, but the value comes from the row through ku. When jn cannot resolve it, the
         /// value is retried first through the user mapping template and then through the domain
         /// mapping template. Only columns named in HCi25 are processed.
         /// </summary>
@@ -178,7 +178,7 @@ namespace ListUpdaterEngine
                                 // it returned is still used.
                                 mappedValue = ku(column.ColumnName, row, false, out TEThVZ);
                                 // Only the first mapping for this destination is used here, unlike
-                                // the loop in B0GnYZ.
+                                // the loop in BuildMappedValues.
                                 if(string.IsNullOrEmpty(TEThVZ)) break;
                                 messages.Append(u.ait() + mapping.Destination + u.aiu() + TEThVZ);
                                 break;
