@@ -966,7 +966,7 @@ namespace ListUpdaterEngine
 
             this.jz = 0;
             this.jw = 0;
-            W6a8KZ = 0;
+            overwrittenCount = 0;
 
             this.MUwWw = 0;
             this.kb = 0;

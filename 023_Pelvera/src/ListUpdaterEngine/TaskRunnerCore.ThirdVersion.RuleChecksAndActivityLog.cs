@@ -714,7 +714,7 @@ namespace ListUpdaterEngine
             hj = 0;
             hk = 0;
             hl = 0;
-            W6a8KZ = 0;
+            overwrittenCount = 0;
             hm = 0;
             hn = 0;
             ho = 0;

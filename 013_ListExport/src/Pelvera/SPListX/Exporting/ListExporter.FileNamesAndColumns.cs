@@ -688,7 +688,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						el += ge;
 						eo += ge;
-						W6a8KZ++;
+						overwrittenCount++;
 					}
 				}
 			}

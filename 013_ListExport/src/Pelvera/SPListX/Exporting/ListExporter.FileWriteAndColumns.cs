@@ -387,7 +387,7 @@ namespace Pelvera.SPListX.Exporting
                         case 3:
                             eu += gr;
                             ex += gr;
-                            W6a8KZ++;
+                            overwrittenCount++;
                             break;
                     }
                 }

@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
             lz = 0;
             ma = 0;
             mc = 0;
-            W6a8KZ = 0;
+            overwrittenCount = 0;
             HFGYp = 0;
             lf = "";
             OOkLy = 1;
@@ -613,14 +613,14 @@ namespace Pelvera.SPListX.Exporting
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
                     ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky);
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
                     ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky};
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky};
                 }
                 S7Jev.AcceptChanges();
                 ke.AcceptChanges();
