@@ -36,7 +36,7 @@ namespace ListExporter.Tests
             siteUrl = siteUrl ?? site.SiteUrl;
             var exporter = new ListExport.ListExporter(siteUrl, siteUrl, list.ID.ToString(), credentials, SPAuthenticationMode.Windows, false, false, "");
             Set(exporter, "_taskoptions", settings);
-            Set(exporter, "drDtpZ", new __n9571a7e38acef1757c493517.ExportContext(list));
+            Set(exporter, "currentList", new __n9571a7e38acef1757c493517.ExportContext(list));
             // The host's progress window listens to the engine's events.
             var events = (App.Core.EventPublisher)typeof(ListExport.ListExporter).GetField("TaskRunnerEventSource", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(exporter);
             events.MessageReceived += (sender, e) => { };

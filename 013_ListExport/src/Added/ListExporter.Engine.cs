@@ -41,12 +41,12 @@ namespace ListExport
 
         private __n9571a7e38acef1757c493517.ExportContext _sourceList
         {
-            get { return drDtpZ; }
+            get { return currentList; }
         }
 
         private __n9571a7e38acef1757c493517.ExportContext _CurrentItem
         {
-            get { return drDtpZ; }
+            get { return currentList; }
         }
 
         /// <summary>The task's settings under the name the view exporters read them by.</summary>
@@ -219,7 +219,7 @@ namespace ListExport
         /// <summary>Marks a new list as the one being exported.</summary>
         private void jw()
         {
-            TBRI1Z = drDtpZ.__na125081a0ea7a5c88b26f709();
+            TBRI1Z = currentList.__na125081a0ea7a5c88b26f709();
             _statis_listsCount++;
         }
 
@@ -470,8 +470,8 @@ namespace ListExport
         {
             get
             {
-                if (openedWeb != null || drDtpZ == null) return openedWeb;
-                Pelvera.SharePoint.Remoting.SPWeb web = drDtpZ.GetParentWeb();
+                if (openedWeb != null || currentList == null) return openedWeb;
+                Pelvera.SharePoint.Remoting.SPWeb web = currentList.GetParentWeb();
                 return new ExportModel.RemoteWeb(web, web.RequestManager);
             }
             set { openedWeb = value; }
@@ -495,7 +495,7 @@ namespace ListExport
         /// <summary>The site connection of the list being exported.</summary>
         private SiteConnection sourceContext
         {
-            get { return drDtpZ == null ? null : drDtpZ.GetSiteContext(); }
+            get { return currentList == null ? null : currentList.GetSiteContext(); }
         }
 
         internal SiteConnection SourceContext
@@ -534,9 +534,9 @@ namespace ListExport
             public bool IsPermissionExportAvailable() { return Options.ExportPermission; }
             public bool CanExportPermissions() { return Options.ExportPermission; }
             public bool HasListItemVersioning() { return Options.ExportItemPermissions; }
-            public string GetSiteUrl() { return owner.drDtpZ.GetWebUrl(); }
-            public object GetCurrentItem() { return owner.drDtpZ; }
-            public Pelvera.SharePoint.Remoting.SPVersion __nb51a80b70327edd44be69cbd() { return owner.drDtpZ.GetParentWeb().Version; }
+            public string GetSiteUrl() { return owner.currentList.GetWebUrl(); }
+            public object GetCurrentItem() { return owner.currentList; }
+            public Pelvera.SharePoint.Remoting.SPVersion __nb51a80b70327edd44be69cbd() { return owner.currentList.GetParentWeb().Version; }
 
             private SiteUserGroup.UserGroupDataTable userGroups;
 
@@ -548,7 +548,7 @@ namespace ListExport
             {
                 if (userGroups != null) return userGroups;
                 var table = new SiteUserGroup.UserGroupDataTable();
-                using (Microsoft.SharePoint.Client.ClientContext context = new Microsoft.SharePoint.Client.ClientContext(owner.drDtpZ.GetWebUrl()))
+                using (Microsoft.SharePoint.Client.ClientContext context = new Microsoft.SharePoint.Client.ClientContext(owner.currentList.GetWebUrl()))
                 {
                     context.Credentials = owner._credentials;
                     Microsoft.SharePoint.Client.UserCollection users = context.Web.SiteUsers;
@@ -617,7 +617,7 @@ namespace ListExport
                 writer.Formatting = System.Xml.Formatting.Indented;
                 writer.WriteStartDocument();
                 writer.WriteStartElement("Groups");
-                using (Microsoft.SharePoint.Client.ClientContext context = new Microsoft.SharePoint.Client.ClientContext(drDtpZ.GetWebUrl()))
+                using (Microsoft.SharePoint.Client.ClientContext context = new Microsoft.SharePoint.Client.ClientContext(currentList.GetWebUrl()))
                 {
                     context.Credentials = _credentials;
                     Microsoft.SharePoint.Client.GroupCollection groups = context.Web.SiteGroups;

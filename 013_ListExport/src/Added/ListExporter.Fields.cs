@@ -443,7 +443,7 @@ namespace ListExport
         private string DestinationPath;
         private string displayText;
         private string docSetCurrentItemInSubItemLoopCount;
-        private __n9571a7e38acef1757c493517.ExportContext drDtpZ;
+        private __n9571a7e38acef1757c493517.ExportContext currentList;
         private string effectiveServerType;
         private string ErrorDetail;
         private string ErrorMessage;
@@ -550,7 +550,7 @@ namespace ListExport
         {
             private string QhSTl;
             private string bIbmf;
-            private __n9571a7e38acef1757c493517.ExportContext drDtpZ;
+            private __n9571a7e38acef1757c493517.ExportContext currentList;
             private string pp;
             private ListExporter pq;
             private int pr;
@@ -561,7 +561,7 @@ namespace ListExport
         partial class FolderRequestPayload
         {
             private string bIbmf;
-            private __n9571a7e38acef1757c493517.ExportContext drDtpZ;
+            private __n9571a7e38acef1757c493517.ExportContext currentList;
             private string pj;
             private ListExporter pk;
             private int pl;
@@ -671,10 +671,10 @@ namespace ListExport
 {
     public partial class ListExporter
     {
-        /// <summary>The list being exported (drDtpZ), under the name the metadata and value code reads it by.</summary>
+        /// <summary>The list being exported (currentList), under the name the metadata and value code reads it by.</summary>
         private ExportEnvironment ExportEnvironment
         {
-            get { return drDtpZ; }
+            get { return currentList; }
         }
     }
 }

@@ -30,12 +30,12 @@ namespace ListExport
 						// display name first, so the column match below finds them.
 						if (string.Equals(field.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2082(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2092(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(field.DisplayName, StringTable.ReadText2102(), StringComparison.InvariantCultureIgnoreCase))
 						{
-							if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+							if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 							{
-								field.DisplayName = this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
+								field.DisplayName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
 							}
 						}
-						foreach (object obj in ((System.Collections.CollectionBase)this.drDtpZ.__nec6e1c77fb34b500939e1aa0()))
+						foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
 						{
 							ColumnDefinition column = (ColumnDefinition)obj;
 							if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != StringTable.ReadStringAt5800Len22() && !this.XDP31.Columns.Contains(column.d6vDpZ()))
@@ -120,9 +120,9 @@ namespace ListExport
 							// empty, which then matches no column.
 							if (string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.InternalName, StringTable.ReadStringAt16732Len18(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+								if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
+									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
@@ -130,7 +130,7 @@ namespace ListExport
 							// Columns are matched by display name, ignoring case. The first match
 							// wins, because every branch of the match breaks out of the column
 							// loop.
-							foreach (object obj in ((System.Collections.CollectionBase)this.drDtpZ.__nec6e1c77fb34b500939e1aa0()))
+							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
 								if (string.Equals(column.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -355,7 +355,7 @@ namespace ListExport
 							// On the SP2010 family an unmatched display name is not reported as
 							// missing. The rule keeps its existing text, and no condition is built
 							// for it.
-							if (!found && this.drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+							if (!found && this.currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
 							{
 								found = true;
 							}
@@ -371,13 +371,13 @@ namespace ListExport
 								{
 									missingFields = rule.SubRules.DisplayName;
 									this.ge = StringTable.ReadText2062() + missingFields + StringTable.ReadText2032();
-									this.eg = StringTable.ReadText2042() + this.drDtpZ.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
 								else
 								{
 									missingFields = missingFields + StringTable.Ч() + rule.SubRules.DisplayName;
 									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2072();
-									this.eg = StringTable.ReadText2042() + this.drDtpZ.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
 								LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2052(), this.ge);
 							}
@@ -435,14 +435,14 @@ namespace ListExport
 						{
 							if (string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.ReadStringAt34404Len46(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, StringTable.И(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.InternalName, StringTable.ReadStringAt16732Len18(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+								if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
 								{
-									titleName = this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
+									titleName = this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()).ytPx1Z();
 								}
 								rule.SubRules.DisplayName = titleName;
 							}
 							found = false;
-							foreach (object obj in ((System.Collections.CollectionBase)this.drDtpZ.__nec6e1c77fb34b500939e1aa0()))
+							foreach (object obj in ((System.Collections.CollectionBase)this.currentList.__nec6e1c77fb34b500939e1aa0()))
 							{
 								ColumnDefinition column = (ColumnDefinition)obj;
 								if (string.Equals(column.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -676,7 +676,7 @@ namespace ListExport
 									}
 								}
 							}
-							if (!found && this.drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+							if (!found && this.currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
 							{
 								found = true;
 							}
@@ -688,13 +688,13 @@ namespace ListExport
 								{
 									missingFields = rule.SubRules.DisplayName;
 									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
-									this.eg = StringTable.ReadText2042() + this.drDtpZ.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
 								else
 								{
 									missingFields = missingFields + StringTable.Ч() + rule.SubRules.DisplayName;
 									this.ge = StringTable.ReadText2022() + missingFields + StringTable.ReadText2032();
-									this.eg = StringTable.ReadText2042() + this.drDtpZ.__na125081a0ea7a5c88b26f709() + StringTable.ю();
+									this.eg = StringTable.ReadText2042() + this.currentList.__na125081a0ea7a5c88b26f709() + StringTable.ю();
 								}
 								LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText2012(), this.ge);
 							}

@@ -249,9 +249,9 @@ namespace ListExport
 
                             strFeatures = FormatFileName(strErrPath);
 
-                            drDtpZ = olistinformation;
+                            currentList = olistinformation;
 
-                            if (drDtpZ != null)
+                            if (currentList != null)
                             {
                                 writtenFileName = "";
                                 ef = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
@@ -263,12 +263,12 @@ namespace ListExport
                                     // Type 101 turns appending on after the rebuild, so later
                                     // lists skip this block; any other type rebuilds on each list
                                     // while appending stays off.
-                                    if (ExportSettings.appendCustomCamlQuery == false && drDtpZ.__nc70b9b68fafe49b265fd7b7b() == 101)
+                                    if (ExportSettings.appendCustomCamlQuery == false && currentList.__nc70b9b68fafe49b265fd7b7b() == 101)
                                     {
                                         mm();
                                         ExportSettings.appendCustomCamlQuery = true;
                                     }
-                                    else if (ExportSettings.appendCustomCamlQuery == false && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                    else if (ExportSettings.appendCustomCamlQuery == false && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                                     {
                                         mm();
                                     }
@@ -278,13 +278,13 @@ namespace ListExport
                                 BuildCamlFilterDisplay(ExportSettings.ItemMetadataRules);
                                 hv = "";
                                 AddExportColumns();
-                                InitializeExport(drDtpZ, ref ColumnSet, true);
-                                KSsPu = drDtpZ.__na125081a0ea7a5c88b26f709();
-                                strListname = drDtpZ.__na125081a0ea7a5c88b26f709();
-                                E1WXf = drDtpZ.__na125081a0ea7a5c88b26f709();
-                                iRmysZ = drDtpZ.__nec6e1c77fb34b500939e1aa0();
-                                App.ExportFilters.CamlRuleBuilder.TimeOffsetMinutes = drDtpZ.b3xyB();
-                                App.ExportFilters.CamlRuleBuilder.VersionMode = drDtpZ.__n44743630dc4ac83e8f128480();
+                                InitializeExport(currentList, ref ColumnSet, true);
+                                KSsPu = currentList.__na125081a0ea7a5c88b26f709();
+                                strListname = currentList.__na125081a0ea7a5c88b26f709();
+                                E1WXf = currentList.__na125081a0ea7a5c88b26f709();
+                                iRmysZ = currentList.__nec6e1c77fb34b500939e1aa0();
+                                App.ExportFilters.CamlRuleBuilder.TimeOffsetMinutes = currentList.b3xyB();
+                                App.ExportFilters.CamlRuleBuilder.VersionMode = currentList.__n44743630dc4ac83e8f128480();
                                 // CreateRootFolder is forced to true while this list is exported;
                                 // the previous value is restored afterwards, so the later
                                 // ExportListNode calls see the user's setting.
@@ -357,11 +357,11 @@ namespace ListExport
             try
             {
 
-                SaveListRecord(drDtpZ);
+                SaveListRecord(currentList);
                 SaveXmlFile();
                 ej = true;
 
-                if (TBRI1Z == null || TBRI1Z != drDtpZ.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
                 {
                     jw();
                 }
@@ -379,7 +379,7 @@ namespace ListExport
                     // objType is passed by reference with Empty as its start value, and the
                     // returned object is cast below according to the type that comes back, so the
                     // cast and the type must always match.
-                    objSearchResults = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objType);
+                    objSearchResults = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     Diagnostics.LogProvider.eWkNW().WriteToLog(StringTable.ReadStringAt2876Len28(), StringTable.ReadText231(), objType.ToString());
                     if (objType == SPD.RequestManagement.RemoteObjectType.Web)
@@ -392,16 +392,16 @@ namespace ListExport
                         ed = true;
                         XewKZ = 0;
 
-                        if (ShouldExportList(drDtpZ))
+                        if (ShouldExportList(currentList))
                         {
                             // The relative path drops the web URL plus one separator character;
                             // for a web URL of 20 characters, the substring starts at index 21.
                             // When KSsPu is no longer than the web URL, the relative path is empty.
-                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
                         }
                         else
                         {
-                            dq = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.__na125081a0ea7a5c88b26f709();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -448,14 +448,14 @@ namespace ListExport
                             ExportSettings.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         }
 
-                        if (ShouldExportList(drDtpZ))
+                        if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
+                            ExportWithViews(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objSearchResults, strBatchID);
 
                         }
                         else
                         {
-                            dq = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.__na125081a0ea7a5c88b26f709();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -503,7 +503,7 @@ namespace ListExport
                         }
 
                         E1WXf = KSsPu;
-                        dq = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
                         bWxRE = 0;
                         xmw2z = "";
@@ -522,7 +522,7 @@ namespace ListExport
                         // the result below can still be Complete.
                         if (CanExport)
                         {
-                            if (ShouldExportList(drDtpZ))
+                            if (ShouldExportList(currentList))
                             {
                                 ExportItem(hh, strFileName, 1, objSearchResults, new Guid(), string.Empty);
                             }
@@ -582,7 +582,7 @@ namespace ListExport
                         }
 
                         E1WXf = KSsPu;
-                        dq = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
                         bWxRE = 0;
                         xmw2z = "";
@@ -592,7 +592,7 @@ namespace ListExport
 
                         if (CanExport)
                         {
-                            if (ShouldExportList(drDtpZ))
+                            if (ShouldExportList(currentList))
                             {
                                 ExportItemToFolder(hh, strFileName, 1, objSearchResults, false, new Guid());
                             }
@@ -707,11 +707,11 @@ namespace ListExport
 
             try
             {
-                SaveListRecord(drDtpZ);
+                SaveListRecord(currentList);
                 SaveXmlFile();
                 ej = true;
 
-                if (TBRI1Z == null || TBRI1Z != drDtpZ.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
                 {
                     jw();
                 }
@@ -735,7 +735,7 @@ namespace ListExport
                     // type, it must also pass the matching object.
                     if (objectType == SPD.RequestManagement.RemoteObjectType.Empty)
                     {
-                        objectResult = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                        objectResult = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
                     }
 
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
@@ -779,13 +779,13 @@ namespace ListExport
                         KSsPu = oSite.__na125081a0ea7a5c88b26f709();
 
 
-                        if (ShouldExportList(drDtpZ))
+                        if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
-                            dq = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.__na125081a0ea7a5c88b26f709();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -823,13 +823,13 @@ namespace ListExport
                             ExportSettings.FolderRuleSettings.ExportIfRuleSatisfied = true;
                         }
 
-                        if (ShouldExportList(drDtpZ))
+                        if (ShouldExportList(currentList))
                         {
-                            ExportWithViews(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
+                            ExportWithViews(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), hh, ExportSettings.FolderOptions.CreateRootFolder, 1, objectResult, strBatchID);
                         }
                         else
                         {
-                            dq = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            dq = currentList.__na125081a0ea7a5c88b26f709();
                             dr = "";
                             ej = false;
                             du = StringTable.ReadText229();
@@ -879,7 +879,7 @@ namespace ListExport
                         }
 
                         E1WXf = KSsPu;
-                        dq = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
                         bWxRE = 0;
                         xmw2z = "";
@@ -888,7 +888,7 @@ namespace ListExport
 
                         if (CanExport)
                         {
-                            if (ShouldExportList(drDtpZ))
+                            if (ShouldExportList(currentList))
                             {
                                 ExportItem(hh, strFileName, 1, objectResult, new Guid(), string.Empty);
                             }
@@ -949,7 +949,7 @@ namespace ListExport
                         }
 
                         E1WXf = KSsPu;
-                        dq = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        dq = currentList.__na125081a0ea7a5c88b26f709();
                         dr = strMainPath;
                         bWxRE = 0;
                         xmw2z = "";
@@ -958,7 +958,7 @@ namespace ListExport
 
                         if (CanExport)
                         {
-                            if (ShouldExportList(drDtpZ))
+                            if (ShouldExportList(currentList))
                             {
                                 ExportItemToFolder(hh, strFileName, 1, objectResult, false, new Guid());
                             }
@@ -1093,7 +1093,7 @@ namespace ListExport
                         // MUwWw reach the saved files.
                         if (blnComplete == false)
                         {
-                            SaveListRecord(drDtpZ);
+                            SaveListRecord(currentList);
                             SaveXmlFile();
                             SaveSummaryRow();
                             SaveDataSetFile();
@@ -1101,19 +1101,19 @@ namespace ListExport
                     }
                 }
                 // ExportFileList runs only when gw is set, and SaveExportFile only when gx is set;
-                // both run after A8vZiZ is closed and before drDtpZ is disposed.
+                // both run after A8vZiZ is closed and before currentList is disposed.
                 if (gw != null)
                     ExportFileList(gu, gv);
 
                 if (gx != null)
                     SaveExportFile();
 
-                // drDtpZ is disposed last because the failure path in the finally block above
+                // currentList is disposed last because the failure path in the finally block above
                 // still passes it to SaveListRecord.
-                if (drDtpZ != null)
+                if (currentList != null)
                 {
-                    drDtpZ.Dispose();
-                    drDtpZ = null;
+                    currentList.Dispose();
+                    currentList = null;
                 }
             }
             catch (Exception e)

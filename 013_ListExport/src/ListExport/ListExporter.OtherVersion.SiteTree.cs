@@ -622,8 +622,8 @@ namespace ListExport
                         try
                         {
                             itemFileName = BuildFileName(fileName);
-                            drDtpZ = list;
-                            if (drDtpZ != null)
+                            currentList = list;
+                            if (currentList != null)
                             {
                                 writtenFileName = "";
                                 ViewList = new System.Collections.Generic.List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
@@ -633,12 +633,12 @@ namespace ListExport
                                 // template 101 sets it, later lists skip both branches.
                                 if (ExportSettings.ItemRuleSettings.ItemFilterQuery == string.Empty && ExportSettings.ItemMetadataRules.Count > 0 || ExportSettings.FolderRuleSettings.FolderFilterQuery == string.Empty && ExportSettings.FolderMetadataRules.Count > 0)
                                 {
-                                    if (!ExportSettings.appendCustomCamlQuery && drDtpZ.__nc70b9b68fafe49b265fd7b7b() == 101)
+                                    if (!ExportSettings.appendCustomCamlQuery && currentList.__nc70b9b68fafe49b265fd7b7b() == 101)
                                     {
                                         RemoveDefaultRules();
                                         ExportSettings.appendCustomCamlQuery = true;
                                     }
-                                    else if (!ExportSettings.appendCustomCamlQuery && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101)
+                                    else if (!ExportSettings.appendCustomCamlQuery && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                                     {
                                         RemoveDefaultRules();
                                     }
@@ -647,15 +647,15 @@ namespace ListExport
                                 BuildFilterQueryForVersion(ExportSettings.ItemMetadataRules);
                                 Prefix = "";
                                 EnsureDataColumns();
-                                LoadColumnSource(drDtpZ, ref ColumnSet, true);
-                                KSsPu = drDtpZ.__na125081a0ea7a5c88b26f709();
-                                listUrl = drDtpZ.__na125081a0ea7a5c88b26f709();
-                                ListRootUrl = drDtpZ.__na125081a0ea7a5c88b26f709();
-                                iRmysZ = drDtpZ.__nec6e1c77fb34b500939e1aa0();
+                                LoadColumnSource(currentList, ref ColumnSet, true);
+                                KSsPu = currentList.__na125081a0ea7a5c88b26f709();
+                                listUrl = currentList.__na125081a0ea7a5c88b26f709();
+                                ListRootUrl = currentList.__na125081a0ea7a5c88b26f709();
+                                iRmysZ = currentList.__nec6e1c77fb34b500939e1aa0();
                                 // These static fields on NameNormalizer are overwritten for each
                                 // list, so they always refer to the list currently being exported.
-                                c.NameNormalizer.jYmgP = drDtpZ.b3xyB();
-                                c.NameNormalizer.bwv = drDtpZ.__n44743630dc4ac83e8f128480();
+                                c.NameNormalizer.jYmgP = currentList.b3xyB();
+                                c.NameNormalizer.bwv = currentList.__n44743630dc4ac83e8f128480();
                                 // This sets a shared option to true while each list is exported.
                                 // The previous value is restored afterwards, so sites visited
                                 // after this one see the original setting.

@@ -48,7 +48,7 @@ namespace ListExport
                         // A new connection and lookup happen only when no target is remembered
                         // yet, or the new target differs from it (case-insensitive, invariant
                         // culture) and the helper check on the lower-cased values fails. Otherwise
-                        // the drDtpZ and ppyWz left by the previous call are reused as they are.
+                        // the currentList and ppyWz left by the previous call are reused as they are.
                         if (this.pv.JQZYnZ == string.Empty || (string.Compare(this.pv.JQZYnZ, this.pv.KSsPu, true, System.Globalization.CultureInfo.InvariantCulture) != 0 && !CryptoHelper.FilterFormatter.__n23ba5b2611ecc51b6cc8f592(this.pv.KSsPu.ToLower(), this.pv.JQZYnZ.ToLower() + StringTable.ReadText026())))
                         {
 
@@ -78,7 +78,7 @@ namespace ListExport
                             // the target. Nothing is exported afterwards.
                             if (remoteListObject == null || objectType == RemoteObjectType.None)
                             {
-                                this.pv.drDtpZ = null;
+                                this.pv.currentList = null;
                                 this.pv.ppyWz = null;
                                 this.pv.bWxRE = -700;
                                 this.pv.du = StringTable.ReadText029();
@@ -105,29 +105,29 @@ namespace ListExport
                                     }
 
                                     this.pv.ppyWz = (__n9571a7e38acef1757c493517.ListNode)remoteListObject;
-                                    this.pv.drDtpZ = null;
+                                    this.pv.currentList = null;
                                 }
                                 else
                                 {
                                     this.pv.fz = "";
                                     this.pv.eh = StringTable.ReadText017();
 
-                                    // Each branch below sets drDtpZ, ppyWz and KSsPu from the
+                                    // Each branch below sets currentList, ppyWz and KSsPu from the
                                     // fetched object or from the list that owns it.
                                     if (objectType == RemoteObjectType.List)
                                     {
-                                        this.pv.drDtpZ = null;
-                                        this.pv.drDtpZ = (__n9571a7e38acef1757c493517.ExportContext)remoteListObject;
-                                        this.pv.ppyWz = this.pv.drDtpZ.KsvQaZ();
-                                        this.pv.KSsPu = this.pv.drDtpZ.__na125081a0ea7a5c88b26f709();
+                                        this.pv.currentList = null;
+                                        this.pv.currentList = (__n9571a7e38acef1757c493517.ExportContext)remoteListObject;
+                                        this.pv.ppyWz = this.pv.currentList.KsvQaZ();
+                                        this.pv.KSsPu = this.pv.currentList.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Folder)
                                     {
 
                                         __n9571a7e38acef1757c493517.DocumentRecord folderRecord = (__n9571a7e38acef1757c493517.DocumentRecord)remoteListObject;
-                                        this.pv.drDtpZ = folderRecord.xmaZdZ();
-                                        this.pv.ppyWz = this.pv.drDtpZ.KsvQaZ();
-                                        this.pv.KSsPu = this.pv.drDtpZ.__na125081a0ea7a5c88b26f709();
+                                        this.pv.currentList = folderRecord.xmaZdZ();
+                                        this.pv.ppyWz = this.pv.currentList.KsvQaZ();
+                                        this.pv.KSsPu = this.pv.currentList.__na125081a0ea7a5c88b26f709();
                                         // This overwrites the value set just above, so KSsPu ends
                                         // up as the folder's own value.
                                         this.pv.KSsPu = folderRecord.__na125081a0ea7a5c88b26f709();
@@ -135,26 +135,26 @@ namespace ListExport
                                     else if (objectType == RemoteObjectType.Item)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItemInfo itemInfo = (__n9571a7e38acef1757c493517.ExportItemInfo)remoteListObject;
-                                        this.pv.drDtpZ = itemInfo.xmaZdZ();
+                                        this.pv.currentList = itemInfo.xmaZdZ();
                                         this.pv.ppyWz = itemInfo.KsvQaZ();
                                         this.pv.KSsPu = itemInfo.__na125081a0ea7a5c88b26f709();
                                     }
                                     else if (objectType == RemoteObjectType.Page)
                                     {
                                         __n9571a7e38acef1757c493517.ExportItem page = (__n9571a7e38acef1757c493517.ExportItem)remoteListObject;
-                                        this.pv.drDtpZ = page.xmaZdZ();
-                                        this.pv.ppyWz = this.pv.drDtpZ.KsvQaZ();
+                                        this.pv.currentList = page.xmaZdZ();
+                                        this.pv.ppyWz = this.pv.currentList.KsvQaZ();
                                         this.pv.KSsPu = page.__na125081a0ea7a5c88b26f709();
                                     }
                                 }
 
-                                if (this.pv.drDtpZ != null)
+                                if (this.pv.currentList != null)
                                 {
-                                    this.pv.InitializeExport(this.pv.drDtpZ, ref this.pv.ColumnSet, true);
+                                    this.pv.InitializeExport(this.pv.currentList, ref this.pv.ColumnSet, true);
 
                                     // Remembered so that a later call for the same target skips
                                     // the reconnect check above.
-                                    this.pv.JQZYnZ = this.pv.drDtpZ.__na125081a0ea7a5c88b26f709();
+                                    this.pv.JQZYnZ = this.pv.currentList.__na125081a0ea7a5c88b26f709();
 
                                     // The filter is rebuilt only when at least one of the list,
                                     // folder or item rules applies a condition. ge is cleared
@@ -167,7 +167,7 @@ namespace ListExport
                                     }
 
                                     if (this.pv.he.Metadata.LateMetadateFileCreation)
-                                        this.pv.ExportMetadata(this.pv.drDtpZ, "");
+                                        this.pv.ExportMetadata(this.pv.currentList, "");
                                 }
                                 else
                                 {
@@ -193,7 +193,7 @@ namespace ListExport
                         // With a resolved list, the search results are exported. With only a site,
                         // a folder node with a non-empty Guid is exported as a folder, and
                         // otherwise the whole list node is exported.
-                        if (this.pv.drDtpZ != null)
+                        if (this.pv.currentList != null)
                         {
                             this.pv.AddExportColumns();
                             this.pv.ExportSearchResults("", objectType, remoteListObject);
@@ -450,8 +450,8 @@ namespace ListExport
             public void Prepare(ListExporter runnerCore, __n9571a7e38acef1757c493517.ExportContext sourceList, __n9571a7e38acef1757c493517.__nbe7a1d185e6dabc5b06fcc62 view, string destinationUrl, string parentENodePath)
             {
                 this.pk = runnerCore;
-                this.drDtpZ = sourceList;
-                this.ppyWz = this.drDtpZ.KsvQaZ();
+                this.currentList = sourceList;
+                this.ppyWz = this.currentList.KsvQaZ();
                 this.pj = destinationUrl;
                 this.PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
 
@@ -503,9 +503,9 @@ namespace ListExport
                             // With no view and no filter, the query depends on which of the two
                             // fields the list has. The first is checked first, and if neither
                             // exists the query is empty.
-                            if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+                            if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
                                 query.iNo03Z(StringTable.ReadText061());
-                            else if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
+                            else if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
                                 query.iNo03Z(StringTable.ReadText048());
                             else
                                 query.iNo03Z(string.Empty);
@@ -572,13 +572,13 @@ namespace ListExport
                         // For values below 2 the item is looked up by one value. Otherwise it is
                         // built from the fields of the result. Int32.Parse throws on text that is
                         // not a number, and that failure is recorded as status -11.
-                        if (this.drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
                         {
-                            csomItem = this.drDtpZ.__nb6187859d86067ddf0365e9c(itemResult.yOvfbZ());
+                            csomItem = this.currentList.__nb6187859d86067ddf0365e9c(itemResult.yOvfbZ());
                         }
                         else
                         {
-                            csomItem = this.pk.drDtpZ.__nfa66ca5b2f4facc246ff30ee(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5(), Int32.Parse(itemResult.zlo9I(), System.Globalization.CultureInfo.InvariantCulture));
+                            csomItem = this.pk.currentList.__nfa66ca5b2f4facc246ff30ee(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5(), Int32.Parse(itemResult.zlo9I(), System.Globalization.CultureInfo.InvariantCulture));
                         }
 
                         if (csomItem != null)
@@ -721,7 +721,7 @@ namespace ListExport
                 this.QhSTl = parentENodePath;
 
                 this.ppyWz = this.pq.ppyWz;
-                this.drDtpZ = this.pq.drDtpZ;
+                this.currentList = this.pq.currentList;
 
                 if (view != null)
                 {
@@ -762,9 +762,9 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(this.bIbmf))
                         {
-                            if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
+                            if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt16732Len18()) != null)
                                 query.iNo03Z(StringTable.ReadText047());
-                            else if (this.drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
+                            else if (this.currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(StringTable.ReadStringAt2556Len14()) != null)
                                 query.iNo03Z(StringTable.ReadText048());
                             else
                                 query.iNo03Z(string.Empty);
@@ -825,13 +825,13 @@ namespace ListExport
 
                     try
                     {
-                        if (this.drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+                        if (this.currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
                         {
-                            csomItem = this.drDtpZ.Ifpm9(itemResult.yOvfbZ());
+                            csomItem = this.currentList.Ifpm9(itemResult.yOvfbZ());
                         }
                         else
                         {
-                            csomItem = this.drDtpZ.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
+                            csomItem = this.currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), (Dictionary<string, object>)itemResult.__n314288376d006b03f9e8c2b5());
                         }
 
                         // Only items that pass the check are counted in GfrrfZ and exported. Any

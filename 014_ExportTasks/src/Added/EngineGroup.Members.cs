@@ -156,7 +156,7 @@ namespace ExportTasks
     {
         private readonly SharePointListExporter yd;
 
-        private readonly ExportApi.ExportOptions drDtpZ;
+        private readonly ExportApi.ExportOptions currentList;
     }
 }
 
@@ -166,7 +166,7 @@ namespace App.Sharepoint.Export
     {
         private readonly ExportTasks.SharePointListExporter ahx;
 
-        private readonly ExportApi.ExportOptions drDtpZ;
+        private readonly ExportApi.ExportOptions currentList;
     }
 
     internal partial class SharePointListStatisticsCalculator

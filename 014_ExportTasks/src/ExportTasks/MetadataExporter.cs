@@ -18,7 +18,7 @@ namespace ExportTasks
 		internal MetadataExporter(SharePointListExporter exporter, ExportApi.ExportOptions options)
 		{
 			yd = exporter;
-			drDtpZ = options;
+			currentList = options;
 		}
 		/// <summary>
 		/// Loading comes before writing, so the XML includes the rows added during the load.
@@ -32,19 +32,19 @@ namespace ExportTasks
 		{
 			try
 			{
-				string str = await drDtpZ.__n3a21fcf66279c01ec0056d00();
-				Uri baseUri = new Uri(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863());
+				string str = await currentList.__n3a21fcf66279c01ec0056d00();
+				Uri baseUri = new Uri(currentList.KsvQaZ().__n35486bd99d56c30be7b46863());
 				Uri uri = new Uri(baseUri, str);
 				// The decoded URL is the key for Rows.Find, so the encoded and decoded forms of
 				// one URL map to the same row.
 				string text3 = HttpUtility.UrlDecode(uri.AbsoluteUri);
-				IList<ExportApi.ExportContext2> list = await drDtpZ.__nec6e1c77fb34b500939e1aa0();
+				IList<ExportApi.ExportContext2> list = await currentList.__nec6e1c77fb34b500939e1aa0();
 				DataRow dataRow = yd.csb.Rows.Find(text3);
 				// Column, field and missing-field rows are added only the first time a URL is
 				// seen. Later runs refresh only the csb row, so detail rows are never duplicated.
 				if (dataRow == null)
 				{
-					yd.csb.Rows.Add(text3, drDtpZ.__n7b5f7f6f439c2f30bd56cdbf(), drDtpZ.__ne8c9393ff2519c6b3e0ef511(), drDtpZ.rlHaW(), drDtpZ.__n33654eb28ecc9a8592229a7c(), true, string.Empty, drDtpZ.__n44743630dc4ac83e8f128480(), drDtpZ.gZyGOZ());
+					yd.csb.Rows.Add(text3, currentList.__n7b5f7f6f439c2f30bd56cdbf(), currentList.__ne8c9393ff2519c6b3e0ef511(), currentList.rlHaW(), currentList.__n33654eb28ecc9a8592229a7c(), true, string.Empty, currentList.__n44743630dc4ac83e8f128480(), currentList.gZyGOZ());
 					// With None, no csc rows are added, but shqTH still gets a row for every
 					// field.
 					if (SharePointListExporter.TaskSettings.Metadata.ExportMetadataColumns != ExportMetadataColumnsOptions.None)
@@ -138,10 +138,10 @@ namespace ExportTasks
 					dataRow.ItemArray = new object[7]
 					{
 						text3,
-						drDtpZ.__n7b5f7f6f439c2f30bd56cdbf(),
-						drDtpZ.__ne8c9393ff2519c6b3e0ef511(),
-						drDtpZ.rlHaW(),
-						drDtpZ.__n33654eb28ecc9a8592229a7c(),
+						currentList.__n7b5f7f6f439c2f30bd56cdbf(),
+						currentList.__ne8c9393ff2519c6b3e0ef511(),
+						currentList.rlHaW(),
+						currentList.__n33654eb28ecc9a8592229a7c(),
 						true,
 						string.Empty
 					};
@@ -156,7 +156,7 @@ namespace ExportTasks
 		}
 		private async Task WriteXmlAsync()
 		{
-			await drDtpZ.__n3a21fcf66279c01ec0056d00();
+			await currentList.__n3a21fcf66279c01ec0056d00();
 			string path = SharePointListExporter.unHF7Z + StringTable.ReadText286();
 			try
 			{

@@ -20,24 +20,24 @@ namespace a {
                 vg = progress;
                 slfJ7 = progress;
                 vf = vj.cyy;
-                ppyWz = vj.drDtpZ.ParentWeb;
-                drDtpZ = vj.drDtpZ;
+                ppyWz = vj.currentList.ParentWeb;
+                currentList = vj.currentList;
                 vi = new Pelvera.SharePoint.Remoting.SPQuery();
                 StringBuilder viewFields = new StringBuilder();
                 // Every field of the list goes into ViewFields, so each collected item carries all
                 // of its values.
-                foreach (SPField field in drDtpZ.Fields) {
+                foreach (SPField field in currentList.Fields) {
                     viewFields.Append(string.Concat(bo.ұ(), TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.InternalName), bo.Ҳ()));
                 }
                 vi.ViewFields = viewFields.ToString();
                 // Allowed on the request manager before the query is issued, so the collect run
                 // can raise ThresholdExceeded instead of simply failing when the list view limit
                 // is hit.
-                drDtpZ.ParentWeb.RequestManager.AllowThresholdSafeExecution = true;
+                currentList.ParentWeb.RequestManager.AllowThresholdSafeExecution = true;
                 vi.ThresholdSafeQuery = bo.ҳ();
                 vi.Query = bo.ҳ();
                 vl = new T();
-                vl.Prepare(vj, drDtpZ, vh);
+                vl.Prepare(vj, currentList, vh);
                 // When an earlier request of this task already hit the threshold, the flag is
                 // still set, so this folder starts with the threshold-safe exporter and never runs
                 // the handler's own query.
@@ -69,7 +69,7 @@ namespace a {
                     // state leaves the task fields as they were.
                     bool flag = state == ListItemCollectState.Completed;
                     if (flag) {
-                        vj.XPmaEZ = drDtpZ.AbsoluteUrl;
+                        vj.XPmaEZ = currentList.AbsoluteUrl;
                         vj.et = vh.AbsoluteUrl;
                         vj.ew = bo.ҝ();
                         // Reset to -1 after completion, alongside the text refresh through
@@ -187,7 +187,7 @@ namespace a {
                     // other type gets j.
                     bool flag2 = vl.ExportHandlerType == Pelvera.XPlica.Exporting.ProcessManagement.ListItemExportHandlerType.Folder;
                     if (flag2) {
-                        bool flag3 = drDtpZ.BaseType == 1;
+                        bool flag3 = currentList.BaseType == 1;
                         c folderHandler;
                         if (flag3) {
                             folderHandler = new ListItemExportTask.d();
@@ -195,13 +195,13 @@ namespace a {
                             folderHandler = new ListItemExportTask.j();
                         }
                         handler = folderHandler;
-                        handler.Prepare(vj, drDtpZ, vh);
+                        handler.Prepare(vj, currentList, vh);
                         // The exporter is built around vl together with the folder handler
                         // prepared just above.
                         result = new ListItemExportTask.FallbackItemExporter(vl, handler, vj);
                     } else {
                         handler = new ListItemExportTask.FilesAndFoldersHandler();
-                        handler.Prepare(vj, drDtpZ, vh);
+                        handler.Prepare(vj, currentList, vh);
                         result = new ListItemExportTask.FallbackItemExporter(vl, vj);
                     }
                 } catch (Exception ex) {

@@ -176,7 +176,7 @@ namespace a
                                         // Neither list is versioned. The existing target is
                                         // forgotten, so a new item is created instead of a
                                         // version.
-                                        if (!drDtpZ.EnableVersioning && !ju.EnableVersioning)
+                                        if (!currentList.EnableVersioning && !ju.EnableVersioning)
                                         {
                                             jw = null;
                                             return true;
@@ -645,7 +645,7 @@ namespace a
                                                     // properties merged with this version's properties.
                                                     // The final flag false marks it as a historic
                                                     // version, and the current-version call passes true.
-                                                    GkkO9Z(drDtpZ, sourceFile.ListItemProperties, version.Properties, false);
+                                                    GkkO9Z(currentList, sourceFile.ListItemProperties, version.Properties, false);
                                                     copied = ob(targetFolder, version);
                                                     if (copied)
                                                     {
@@ -723,7 +723,7 @@ namespace a
                                             SYKVk += gw;
                                             gv = true;
 
-                                            GkkO9Z(drDtpZ, sourceFile.ListItemProperties, sourceFile.Properties, true);
+                                            GkkO9Z(currentList, sourceFile.ListItemProperties, sourceFile.Properties, true);
                                             copied = ob(targetFolder, sourceFile);
                                             if (copied)
                                             {
@@ -818,7 +818,7 @@ namespace a
                 if (nothingExported && czm)
                 {
                     report = true;
-                    if (drDtpZ.EnableVersioning)
+                    if (currentList.EnableVersioning)
                         ew = bo.cgk();
                     else
                         ew = bo.cgu();
@@ -975,7 +975,7 @@ namespace a
 
                                                     // The item version's own properties are passed as
                                                     // both the item data and the version data.
-                                                    GkkO9Z(drDtpZ, version.Properties, version.Properties, false);
+                                                    GkkO9Z(currentList, version.Properties, version.Properties, false);
                                                     copied = oe(targetFolder, version, ref jw);
 
                                                     versionCount++;
@@ -1033,7 +1033,7 @@ namespace a
                                             SYKVk += gw;
                                             gv = true;
 
-                                            GkkO9Z(drDtpZ, sourceItem.ListItemProperties, sourceItem.Properties, true);
+                                            GkkO9Z(currentList, sourceItem.ListItemProperties, sourceItem.Properties, true);
                                             copied = oe(targetFolder, sourceItem, ref jw);
 
                                             nothingExported = false;
@@ -1120,7 +1120,7 @@ namespace a
                     // Unlike files, an item that exports nothing also counts toward fn.
                     fn++;
 
-                    if (drDtpZ.EnableVersioning)
+                    if (currentList.EnableVersioning)
                         ew = bo.cgk();
                     else
                         ew = bo.cgu();

@@ -155,7 +155,7 @@ Namespace ReferenceSelection
 
         Private ppyWz As IRemoteSessionSource
         Private ui6HsZ As TemplateCatalog
-        Private drDtpZ As ListDataResult
+        Private currentList As ListDataResult
         Private SWwCbZ As RemoteListResultWithFields
 
         ''' <summary>Go loads the fields of a well-formed web address only (the list's own check follows in the load).</summary>

@@ -466,10 +466,10 @@ Partial Public Class ReferenceSettingsDialog
             ' returned form data.
             Select Case objectType
                 Case RemoteObjectType.List
-                    Me.drDtpZ = CType(response, ListDataResult)
+                    Me.currentList = CType(response, ListDataResult)
                 Case RemoteObjectType.Form
                     Me.SWwCbZ = CType(response, RemoteListResultWithFields)
-                    Me.drDtpZ = Me.SWwCbZ.xmaZdZ()
+                    Me.currentList = Me.SWwCbZ.xmaZdZ()
                 Case Else
                     MessageBox.Show(CType(Me.Notifier.__n225c919d3a5af953c53f6bef(), IWin32Window), ResourceStrings.cyl(), _
                                     AppHost.eWkNW().ProductName, _
@@ -480,10 +480,10 @@ Partial Public Class ReferenceSettingsDialog
             ' The Tag is set even when the object type is not recognised, so Go will not retry the
             ' same URL until the text is edited.
             Me.UrlTextBox.Tag = Me.UrlTextBox.Text
-            If Me.drDtpZ IsNot Nothing Then
-                If Me.drDtpZ.__nec6e1c77fb34b500939e1aa0() IsNot Nothing Then
+            If Me.currentList IsNot Nothing Then
+                If Me.currentList.__nec6e1c77fb34b500939e1aa0() IsNot Nothing Then
                     Dim field As ReferenceItem
-                    For Each field In Me.drDtpZ.__nec6e1c77fb34b500939e1aa0()
+                    For Each field In Me.currentList.__nec6e1c77fb34b500939e1aa0()
                         Me.AvailableFieldsListBox.Items.Add(field.ytPx1Z())
                     Next
                     ' The list is sorted and uses MultiSimple selection, so this preselects the

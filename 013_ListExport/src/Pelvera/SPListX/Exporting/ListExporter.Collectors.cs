@@ -46,7 +46,7 @@ namespace Pelvera.SPListX.Exporting
                 ml = mj.azs;
 
                 ppyWz = mj.ppyWz;
-                drDtpZ = mj.drDtpZ;
+                currentList = mj.currentList;
                 
                 String CAML = mj.clImz;
 
@@ -58,9 +58,9 @@ namespace Pelvera.SPListX.Exporting
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
-                // Adds one entry per field of drDtpZ, each built as b.ar.uw() + converted name +
+                // Adds one entry per field of currentList, each built as b.ar.uw() + converted name +
                 // b.ar.ux(). The built text is set on the query whatever branch follows.
-                foreach (__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                 {
                     fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.d6vDpZ()) + b.ar.ux());
                 }
@@ -113,13 +113,13 @@ namespace Pelvera.SPListX.Exporting
                             // With no view and no user query, the query depends on which of two
                             // fields the list has. The b.ar.uz() field is checked first, and a
                             // list with neither field gets an empty query.
-                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
                             {
                                 mn.iNo03Z(b.ar.vh());
                             }
                             else
                             {
-                                if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
                                 {
                                     mn.iNo03Z(b.ar.vc());
                                 }
@@ -343,7 +343,7 @@ namespace Pelvera.SPListX.Exporting
 
                     try
                     {
-                        persistedViews = drDtpZ.__nb6187859d86067ddf0365e9c(collectResult.yOvfbZ());
+                        persistedViews = currentList.__nb6187859d86067ddf0365e9c(collectResult.yOvfbZ());
 
                         if (persistedViews != null)
                         {
@@ -426,7 +426,7 @@ namespace Pelvera.SPListX.Exporting
                 QhSTl = exportlistName;
 
                 ppyWz = mr.ppyWz;
-                drDtpZ = mr.drDtpZ;
+                currentList = mr.currentList;
                 
                 String CAML = mr.clImz;
 
@@ -440,7 +440,7 @@ namespace Pelvera.SPListX.Exporting
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
-                foreach (__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                 {
                     fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.d6vDpZ()) + b.ar.ux());
                 }
@@ -481,13 +481,13 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
                             {
                                 mv.iNo03Z(b.ar.va());
                             }
                             else
                             {
-                                if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
                                 {
                                     mv.iNo03Z(b.ar.vc());
                                 }
@@ -687,7 +687,7 @@ namespace Pelvera.SPListX.Exporting
                     persistedViews = null;
                     try
                     {
-                        persistedViews = drDtpZ.Ifpm9(collectResult.yOvfbZ());
+                        persistedViews = currentList.Ifpm9(collectResult.yOvfbZ());
 
                         if (persistedViews != null && persistedViews.__ncaf97de34d89f8a7e0b0c006())
                         {
@@ -892,7 +892,7 @@ namespace Pelvera.SPListX.Exporting
                 ng = ne.azs;
 
                 ppyWz = ne.ppyWz;
-                drDtpZ = ne.drDtpZ;
+                currentList = ne.currentList;
                 
                 String CAML = ne.clImz;
 
@@ -905,7 +905,7 @@ namespace Pelvera.SPListX.Exporting
 
                 StringBuilder fieldRefBuilder = new StringBuilder();
 
-                foreach (__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                foreach (__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                 {
                     fieldRefBuilder.Append(b.ar.uw() + __nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(field.d6vDpZ()) + b.ar.ux());
                 }
@@ -946,13 +946,13 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (String.IsNullOrEmpty(CAML))
                         {
-                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
+                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.uz()) != null)
                             {
                                 ni.iNo03Z(b.ar.vh());
                             }
                             else
                             {
-                                if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
+                                if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.ar.vb()) != null)
                                 {
                                     ni.iNo03Z(b.ar.vc());
                                 }
@@ -1144,7 +1144,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Unlike class j, empty data (the check returning false) is logged and not
                         // exported.
-                        persistedViews = drDtpZ.FFk8VZ(collectResult.yOvfbZ());
+                        persistedViews = currentList.FFk8VZ(collectResult.yOvfbZ());
 
                         if (persistedViews != null && persistedViews.__ncaf97de34d89f8a7e0b0c006())
                         {

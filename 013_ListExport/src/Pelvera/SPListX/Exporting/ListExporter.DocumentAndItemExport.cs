@@ -847,7 +847,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Attachments are exported only when this value is not 1, which is
                                 // the same test the final block uses.
-                                if (drDtpZ.__n44743630dc4ac83e8f128480() != 1)
+                                if (currentList.__n44743630dc4ac83e8f128480() != 1)
                                 {
 
 
@@ -964,7 +964,7 @@ namespace Pelvera.SPListX.Exporting
                     // Nested items never log their own row here. A top-level item with no
                     // attachments and status 1 keeps its row, and a null kx is turned into an
                     // empty string.
-                    if (hw.Metadata.CreateMetadataFile && hw.FileOptions.ExportPhysicalFile && drDtpZ.__n44743630dc4ac83e8f128480() != 1)    
+                    if (hw.Metadata.CreateMetadataFile && hw.FileOptions.ExportPhysicalFile && currentList.__n44743630dc4ac83e8f128480() != 1)    
                          {
 
                             if (item.__nfc0d25438ea2676ecba47270() != null && item.__nfc0d25438ea2676ecba47270().__n6c1a4fba56a15cfa724cfd8f().Count == 0 && bWxRE == 1)
@@ -979,7 +979,7 @@ namespace Pelvera.SPListX.Exporting
                             else if (isNested == true)
                                 jg = false;
                          }
-                         else if (drDtpZ.__n44743630dc4ac83e8f128480() != 0)
+                         else if (currentList.__n44743630dc4ac83e8f128480() != 0)
                          {
 
                                 if (isNested == true)
@@ -1135,7 +1135,7 @@ namespace Pelvera.SPListX.Exporting
 
                                 if (isWritten)
                                 {
-                                    if ((int)drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()>1)
+                                    if ((int)currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede()>1)
                                     {
                                         lc = jc.ToString();
 

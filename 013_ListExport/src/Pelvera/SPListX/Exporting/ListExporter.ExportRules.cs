@@ -303,7 +303,7 @@ namespace Pelvera.SPListX.Exporting
             DateTime boundaryDate;
             try
             {
-                boundaryDate = dateTime.AddMinutes(-drDtpZ.b3xyB()).Date;
+                boundaryDate = dateTime.AddMinutes(-currentList.b3xyB()).Date;
             }
             catch (Exception ex)
             {
@@ -1003,7 +1003,7 @@ namespace Pelvera.SPListX.Exporting
                         foreach (
                             __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339
                                 field in (CollectionBase)
-                                      drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                                      currentList.__nec6e1c77fb34b500939e1aa0())
                         {
                             // A column is skipped when the field's internal name equals Ѓ, or when
                             // a column with that name already exists. The existence check prevents

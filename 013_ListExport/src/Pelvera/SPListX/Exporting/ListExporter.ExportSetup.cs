@@ -144,7 +144,7 @@ namespace Pelvera.SPListX.Exporting
                                 // The top-level folder entry for a location is skipped only in one
                                 // case: physical files are exported, empty-item folders are off,
                                 // and the code value is 1.
-                                if (this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || !this.hw.FileOptions.ExportPhysicalFile || drDtpZ.__n44743630dc4ac83e8f128480() != 1)
+                                if (this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || !this.hw.FileOptions.ExportPhysicalFile || currentList.__n44743630dc4ac83e8f128480() != 1)
                                 {
                                     pl(location, folderPath, itemUrl, parentId);
                                 }
@@ -153,7 +153,7 @@ namespace Pelvera.SPListX.Exporting
                             // go to the else branch, which trims the path and may package them.
                             if (this.umLokZ && location.xmaZdZ().__nc70b9b68fafe49b265fd7b7b() != 108)
                             {
-                                if (this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || (drDtpZ.__n44743630dc4ac83e8f128480() != 1))
+                                if (this.hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || (currentList.__n44743630dc4ac83e8f128480() != 1))
                                 {
                                     qi(location, isItemMetadata, createListFolder, folderPath, folderName, context, ref folderCreated);
 
@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.Exception ex)
                 {
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
-                        bg.aen(), bg.aph(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
+                        bg.aen(), bg.aph(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
                 }
             }
             finally
@@ -260,7 +260,7 @@ namespace Pelvera.SPListX.Exporting
                 {
                     if (folderCreated)
                     {
-                        if (hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || (drDtpZ.__n44743630dc4ac83e8f128480() != 1))
+                        if (hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || (currentList.__n44743630dc4ac83e8f128480() != 1))
                         {
                             if (this.hw.FileOptions.RetainCreatedDate)
                             {
@@ -295,7 +295,7 @@ namespace Pelvera.SPListX.Exporting
                 catch (System.Exception ex)
                 {
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(
-                        bg.aen(), bg.api(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
+                        bg.aen(), bg.api(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listUrl, folderPath });
 
                 }
             }

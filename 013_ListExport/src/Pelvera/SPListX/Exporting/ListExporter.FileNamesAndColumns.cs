@@ -310,7 +310,7 @@ namespace Pelvera.SPListX.Exporting
 
 						// The item's own dates are used only in this mode. Otherwise the current
 						// time stays in place until the dates passed in are used at the end.
-						if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+						if (currentList.__n44743630dc4ac83e8f128480() == 1)
 						{
 							createdDate = streamExport.__n0fc594b1c5bd7c30c6eac959();
 							modifiedDate = streamExport.__nd0fc033fe0615cbd05cb88c8();
@@ -379,7 +379,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						fileMode = FileMode.CreateNew;
 						bWxRE = 1;
-						if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+						if (currentList.__n44743630dc4ac83e8f128480() == 1)
 						{
 							dt = be.akm();
 						}
@@ -555,7 +555,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							if (string.IsNullOrEmpty(xmw2z))
 							{
-								if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+								if (currentList.__n44743630dc4ac83e8f128480() == 1)
 								{
 									dt = be.akl();
 								}
@@ -618,7 +618,7 @@ namespace Pelvera.SPListX.Exporting
 				// file. With packaging turned on, the file dates are left alone.
 				if (writeSuccessful == true && hc.CompressionSettings.EnablePackaging == false)
 				{
-					if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+					if (currentList.__n44743630dc4ac83e8f128480() == 1)
 					{
 						if (hc.FileOptions.RetainCreatedDate)
 						{
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+							if (currentList.__n44743630dc4ac83e8f128480() == 1)
 							{
 								er++;
 							}
@@ -1126,7 +1126,7 @@ namespace Pelvera.SPListX.Exporting
 					string returnValue = hb.MFcEb().rcq6mZ(ppyWz.__n1953fde343b39b9acb0f4be5(),
 														hb,
 														columnData.tc.ToString(),
-														drDtpZ,
+														currentList,
 														ref error);
 					// If the conversion reports an error, the raw value is written instead.
 					if (string.IsNullOrEmpty(error))

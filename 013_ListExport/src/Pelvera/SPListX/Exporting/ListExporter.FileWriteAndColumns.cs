@@ -39,7 +39,7 @@ namespace Pelvera.SPListX.Exporting
                         eh = gr.ToString();
                         // Only type 1 reads the created and modified dates from the file item. For
                         // other types the caller's createdDate and modifiedDate are used later.
-                        if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                        if (currentList.__n44743630dc4ac83e8f128480() == 1)
                         {
                             sourceCreatedDate = fileItem.__n0fc594b1c5bd7c30c6eac959();
                             sourceModifiedDate = fileItem.__nd0fc033fe0615cbd05cb88c8();
@@ -98,7 +98,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         fileMode = System.IO.FileMode.CreateNew;
                         bWxRE = 1;
-                        if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                        if (currentList.__n44743630dc4ac83e8f128480() == 1)
                         {
                             ec = b.ar.acz();
                         }
@@ -260,7 +260,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (string.IsNullOrEmpty(xmw2z) == true)
                             {
-                                if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                                if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
                                     ec = b.ar.ads();
                                 }
@@ -320,7 +320,7 @@ namespace Pelvera.SPListX.Exporting
                 // the source item. Any other type uses the dates passed in by the caller.
                 if (isSaved == true)
                 {
-                    if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                    if (currentList.__n44743630dc4ac83e8f128480() == 1)
                     {
                         if (fz.FileOptions.RetainCreatedDate)
                         {
@@ -372,7 +372,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 NNjy9++;
                             }
-                            else if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                            else if (currentList.__n44743630dc4ac83e8f128480() == 1)
                             {
                                 fa++;
                             }
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                             // kr runs once per request.
                             if (A8vZiZ.ZPW2Q)
                             {
-                                kr(drDtpZ.__na125081a0ea7a5c88b26f709(), A8vZiZ.azn);
+                                kr(currentList.__na125081a0ea7a5c88b26f709(), A8vZiZ.azn);
                                 A8vZiZ.ZPW2Q = false;
                             }
                             PopulateFieldValues(listInfo, useItemValues, itemValues, propertyValues);

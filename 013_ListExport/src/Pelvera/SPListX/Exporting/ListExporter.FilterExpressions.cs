@@ -41,7 +41,7 @@ namespace Pelvera.SPListX.Exporting
                         // Rules are matched to columns by display name, ignoring case under the
                         // invariant culture. The loop breaks at the first match, so a duplicate
                         // display name later in the list is never used.
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in (IEnumerable)this.drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in (IEnumerable)this.currentList.__nec6e1c77fb34b500939e1aa0())
                         {
                             // fieldFound is cleared on every column that does not match and set
                             // only on a match. After the loop it shows whether some column matched
@@ -202,15 +202,15 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 missingFields = rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                // eo names the list given by drDtpZ. It is the same text for the
+                                // eo names the list given by currentList. It is the same text for the
                                 // first missing column and for later ones.
-                                this.eo = b.ar.ј() + this.drDtpZ.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
                             }
                             else
                             {
                                 missingFields = missingFields + b.ar.њ() + rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                this.eo = b.ar.ј() + this.drDtpZ.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
                             }
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
                         }
@@ -257,7 +257,7 @@ namespace Pelvera.SPListX.Exporting
                     if (rules.SubRules != null)
                     {
                         rules.SubRules.DisplayName = rules.SubRules.DisplayName.Replace(b.ar.н(), string.Empty).Trim();
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in (IEnumerable)this.drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in (IEnumerable)this.currentList.__nec6e1c77fb34b500939e1aa0())
                         {
                             if (!string.Equals(column.ytPx1Z(), rules.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                             {
@@ -395,13 +395,13 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 missingFields = rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                this.eo = b.ar.ј() + this.drDtpZ.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
                             }
                             else
                             {
                                 missingFields = missingFields + b.ar.њ() + rules.SubRules.DisplayName;
                                 this.ib = b.ar.і() + missingFields + b.ar.ї();
-                                this.eo = b.ar.ј() + this.drDtpZ.__na125081a0ea7a5c88b26f709() + b.ar.љ();
+                                this.eo = b.ar.ј() + this.currentList.__na125081a0ea7a5c88b26f709() + b.ar.љ();
                             }
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ѕ(), this.ib);
                         }

@@ -21,7 +21,7 @@ namespace Pelvera.SPListX.Exporting {
             // Runs only when empty top-level folders are not being made up front and the list type
             // check returns 1. In any other case the folders are expected to come from the normal
             // folder pass.
-            if (!hw.FolderOptions.CreateTopLevelFolderForEmptyListItems && drDtpZ.__n44743630dc4ac83e8f128480() == 1) {
+            if (!hw.FolderOptions.CreateTopLevelFolderForEmptyListItems && currentList.__n44743630dc4ac83e8f128480() == 1) {
                 System.Collections.Generic.List<__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> parentFolders = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a>();
                 System.Collections.Generic.Dictionary<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a> folderMap = new System.Collections.Generic.Dictionary<string, __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a>();
                 string currentPath = string.Empty;
@@ -346,15 +346,15 @@ namespace Pelvera.SPListX.Exporting {
                 try {
                     // The list folder is only made when the list has items, or when empty
                     // top-level folders are asked for, and only for a list with a real id.
-                    if (drDtpZ.__nca6afaa0bee23aa7b51b4e07() > 0 || hw.FolderOptions.CreateTopLevelFolderForEmptyListItems) {
+                    if (currentList.__nca6afaa0bee23aa7b51b4e07() > 0 || hw.FolderOptions.CreateTopLevelFolderForEmptyListItems) {
                         if (createFolder && listId != System.Guid.Empty) {
                             string folderName = x3HNg(list.BYp5WZ());
                             folderPath = System.IO.Path.Combine(folderPath, folderName);
                             errorMessage = string.Empty;
                             kr = bg.aov();
                             ks = bg.apt();
-                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
-                            E1WXf = string.Concat(drDtpZ.__na125081a0ea7a5c88b26f709(), bg.җ());
+                            kt = currentList.__na125081a0ea7a5c88b26f709();
+                            E1WXf = string.Concat(currentList.__na125081a0ea7a5c88b26f709(), bg.җ());
                             ku = folderPath;
                             lf = list.BYp5WZ();
                             OOkLy = 1;
@@ -410,7 +410,7 @@ namespace Pelvera.SPListX.Exporting {
                         ma++;
                         G5S1RZ++;
                         MB3y8Z = location.g1ReX();
-                        ps(drDtpZ.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                        ps(currentList.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
                         mb = 0;
                         G5S1RZ = 0;
                         lt = 0d;
@@ -419,7 +419,7 @@ namespace Pelvera.SPListX.Exporting {
                         folderRequested = false;
                         rb();
                         MB3y8Z = location.g1ReX();
-                        ps(drDtpZ.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
+                        ps(currentList.__na125081a0ea7a5c88b26f709(), ku, mb, G5S1RZ, lt, ls);
                         mb = 0;
                         G5S1RZ = 0;
                         lt = 0d;
@@ -468,14 +468,14 @@ namespace Pelvera.SPListX.Exporting {
                             permissionTask = factory.StartNew(permissionReader);
                         }
                         kt = closure.IKGNs.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                        contentType = drDtpZ.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(closure.IKGNs.__na9ab47c819acd40444456dc7());
+                        contentType = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(closure.IKGNs.__na9ab47c819acd40444456dc7());
                         // For lists of type 0, every folder is exported as an item. For type 1,
                         // exportAsItem stays false in both outcomes of the inner check.
-                        if (drDtpZ.__n44743630dc4ac83e8f128480() == 1) {
-                            if (contentType != null && !contentType.xRXJGZ.Equals(bg.apr(), System.StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511()) {
+                        if (currentList.__n44743630dc4ac83e8f128480() == 1) {
+                            if (contentType != null && !contentType.xRXJGZ.Equals(bg.apr(), System.StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511()) {
                                 exportAsItem = false;
                             }
-                        } else if (drDtpZ.__n44743630dc4ac83e8f128480() == 0) {
+                        } else if (currentList.__n44743630dc4ac83e8f128480() == 0) {
                             exportAsItem = true;
                         }
                         if (umLokZ) {
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting {
             }
             // Lists not of type 1 use the ae item request with no location. Type-1 lists take the
             // second branch, which uses the ab request tied to the location.
-            if (!hw.FolderOptions.ImportFolderStructureOnly && bqj && exportItems && drDtpZ.__n44743630dc4ac83e8f128480() != 1 && umLokZ) {
+            if (!hw.FolderOptions.ImportFolderStructureOnly && bqj && exportItems && currentList.__n44743630dc4ac83e8f128480() != 1 && umLokZ) {
                 ListExporter.ListCollector<ListExporter.ae> itemRequest = null;
                 kr = bg.apj();
                 ks = bg.apk();
@@ -548,13 +548,13 @@ namespace Pelvera.SPListX.Exporting {
                 }
                 // SharePoint 2007 sites ignore the filter unless the list template is 101, so the
                 // request is sent unfiltered.
-                if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
                     clImz = string.Empty;
                     hi = false;
                 }
                 try {
                     try {
-                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
+                        itemRequest = new ListExporter.ListCollector<ListExporter.ae>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, string.Empty);
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemRequest, false, "");
                     } catch (System.Exception ex) {
                         __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apl(), ex.Message);
@@ -571,7 +571,7 @@ namespace Pelvera.SPListX.Exporting {
                     lr = 0;
                 }
             } else if (!hw.FolderOptions.ImportFolderStructureOnly && bqj) {
-                if (exportItems && drDtpZ.__n44743630dc4ac83e8f128480() == 1 && umLokZ) {
+                if (exportItems && currentList.__n44743630dc4ac83e8f128480() == 1 && umLokZ) {
                     ListExporter.ListCollector<ListExporter.ab> rootItemRequest = null;
                     kr = bg.apm();
                     ks = bg.brf();
@@ -590,18 +590,18 @@ namespace Pelvera.SPListX.Exporting {
                     } else {
                         clImz = bg.abj();
                     }
-                    if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                    if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
                         clImz = string.Empty;
                         hi = false;
                     }
                     try {
                         try {
-                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                            rootItemRequest = new ListExporter.ListCollector<ListExporter.ab>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                             hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, rootItemRequest, false, "");
                         } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{soapEx.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         } catch (System.Exception ex) {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apn(), new object[]{ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                         }
                     } finally {
                         rootItemRequest = null;
@@ -640,18 +640,18 @@ namespace Pelvera.SPListX.Exporting {
                 } else {
                     clImz = bg.aed();
                 }
-                if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101) {
+                if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SharePoint2007 && currentList.__nc70b9b68fafe49b265fd7b7b() != 101) {
                     clImz = string.Empty;
                     hh = false;
                 }
                 try {
                     try {
-                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, drDtpZ.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
+                        folderRequest = new ListExporter.ListCollector<ListExporter.FilesAndFoldersHandler>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath, currentList.__n75d6f53eed260574c386292f(), list, progressShare, location.g1ReX());
                         hv.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, folderRequest, false, "");
                     } catch (System.Web.Services.Protocols.SoapException soapEx) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{soapEx.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     } catch (System.Exception ex) {
-                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
+                        __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.apq(), new object[]{ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), folderUrl, folderPath});
                     }
                 } finally {
                     folderRequest = null;

@@ -309,13 +309,13 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 folderProcessed = true;
                                 dy = folder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                listSettings = drDtpZ.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(folder.__na9ab47c819acd40444456dc7());
-                                if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                                listSettings = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(folder.__na9ab47c819acd40444456dc7());
+                                if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
-                                    if (listSettings != null && !listSettings.xRXJGZ.Equals(b.ar.vs(), StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511())
+                                    if (listSettings != null && !listSettings.xRXJGZ.Equals(b.ar.vs(), StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511())
                                         exportListDirectly = false;
                                 }
-                                else if (drDtpZ.__n44743630dc4ac83e8f128480() == 0)
+                                else if (currentList.__n44743630dc4ac83e8f128480() == 0)
                                     exportListDirectly = true;
                                 if (umLokZ)
                                 {
@@ -448,7 +448,7 @@ namespace Pelvera.SPListX.Exporting
                                 try
                                 {
                                     folderProcessed = false;
-                                    if (drDtpZ.__nca6afaa0bee23aa7b51b4e07() > 0 || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
+                                    if (currentList.__nca6afaa0bee23aa7b51b4e07() > 0 || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                                     {
                                         if (exportItemFolder && itemId != Guid.Empty)
                                         {
@@ -589,7 +589,7 @@ namespace Pelvera.SPListX.Exporting
                         return false;
                     if (!fz.FolderOptions.ImportFolderStructureOnly && azy)
                     {
-                        if (hasItems && drDtpZ.__n44743630dc4ac83e8f128480() != 1 && umLokZ)
+                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() != 1 && umLokZ)
                         {
                             itemRequest = null;
                             dw = b.ar.wj();
@@ -607,7 +607,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    itemRequest = new ListExporter.j(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
+                                    itemRequest = new ListExporter.j(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
                                     fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, itemRequest, false);
                                 }
                                 catch (Exception ex)
@@ -628,7 +628,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     if (!fz.FolderOptions.ImportFolderStructureOnly && azy)
                     {
-                        if (hasItems && drDtpZ.__n44743630dc4ac83e8f128480() == 1 && umLokZ)
+                        if (hasItems && currentList.__n44743630dc4ac83e8f128480() == 1 && umLokZ)
                         {
                             alternateItemRequest = null;
                             dw = b.ar.wn();
@@ -646,16 +646,16 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 try
                                 {
-                                    alternateItemRequest = new ListExporter.n(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level);
+                                    alternateItemRequest = new ListExporter.n(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level);
                                     fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportListItems, alternateItemRequest, false);
                                 }
                                 catch (System.Web.Services.Protocols.SoapException ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                                 catch (Exception ex)
                                 {
-                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wq(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                                 }
                             }
                             finally
@@ -691,16 +691,16 @@ namespace Pelvera.SPListX.Exporting
                         {
                             try
                             {
-                                folderRequest = new ListExporter.k(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, drDtpZ.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
+                                folderRequest = new ListExporter.k(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath, currentList.__n75d6f53eed260574c386292f(), listItem, level, status.g1ReX());
                                 fy.__n0b962b8715ea7f0ad902a6ee(RequestType.ExportFolders, folderRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                             catch (Exception ex)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wu(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                             }
                         }
                         finally
@@ -716,7 +716,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.wv(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             finally
@@ -733,7 +733,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception ex)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(b.ar.vl(), b.ar.ww(), new object[] { ex.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), sourceUrl, targetPath });
                 }
             }
             return true;

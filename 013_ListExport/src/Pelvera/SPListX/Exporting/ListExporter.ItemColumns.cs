@@ -187,7 +187,7 @@ namespace Pelvera.SPListX.Exporting
 						if (secondUser.Contains(bg.awd()))
 						{
 							string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(secondUser);
-							secondUser = drDtpZ.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
+							secondUser = currentList.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
 						}
 					}
 					if (values.ContainsKey(bg.М()))
@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
 						if (firstUser.Contains(bg.awd()))
 						{
 							string loginName2 = __n39ffb7a14bf91d51421f087a.C5vhlZ(firstUser);
-							firstUser = drDtpZ.KsvQaZ().ZGeodZ(loginName2, UserNameQueryType.FullName);
+							firstUser = currentList.KsvQaZ().ZGeodZ(loginName2, UserNameQueryType.FullName);
 						}
 					}
 				}
@@ -409,7 +409,7 @@ namespace Pelvera.SPListX.Exporting
 									if (obj.ToString().Contains(bg.awd()))
 									{
 										string loginName = __n39ffb7a14bf91d51421f087a.C5vhlZ(obj.ToString());
-										column.wu = drDtpZ.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
+										column.wu = currentList.KsvQaZ().ZGeodZ(loginName, UserNameQueryType.FullName);
 									}
 								}
 								catch (Exception ex3)
@@ -523,7 +523,7 @@ namespace Pelvera.SPListX.Exporting
 				else if (string.Equals(column.fPbqP, bg.avp()))
 				{
 					string error = string.Empty;
-					string text = hv.MFcEb().rcq6mZ(ppyWz.__n1953fde343b39b9acb0f4be5(), hv, column.wu.ToString(), drDtpZ, ref error);
+					string text = hv.MFcEb().rcq6mZ(ppyWz.__n1953fde343b39b9acb0f4be5(), hv, column.wu.ToString(), currentList, ref error);
 					if (string.IsNullOrEmpty(error))
 					{
 						A8vZiZ.ButXn(text);
@@ -713,7 +713,7 @@ namespace Pelvera.SPListX.Exporting
 							// repeated.
 							if (A8vZiZ.ZPW2Q)
 							{
-								pw(drDtpZ.__na125081a0ea7a5c88b26f709(), A8vZiZ.bqx);
+								pw(currentList.__na125081a0ea7a5c88b26f709(), A8vZiZ.bqx);
 								A8vZiZ.ZPW2Q = false;
 							}
 							FillColumnValues(context, useFieldValues, fieldValues, properties);
@@ -760,7 +760,7 @@ namespace Pelvera.SPListX.Exporting
 							// The success status is set only when messages exist, physical files
 							// are off, or the source is not a library. A library file export with
 							// no message keeps its current kx.
-							if (!string.IsNullOrEmpty(xmw2z) || !hw.FileOptions.ExportPhysicalFile || drDtpZ.__n44743630dc4ac83e8f128480() != 1)
+							if (!string.IsNullOrEmpty(xmw2z) || !hw.FileOptions.ExportPhysicalFile || currentList.__n44743630dc4ac83e8f128480() != 1)
 							{
 								kx = bg.aev();
 							}

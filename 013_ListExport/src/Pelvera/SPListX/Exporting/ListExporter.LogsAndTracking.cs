@@ -448,8 +448,8 @@ namespace Pelvera.SPListX.Exporting
                         {
                             bool found = false;
                             // The scan continues after a match, and found stays true once set.
-                            // Only condition fields with no matching column in drDtpZ go to kk.
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 data in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                            // Only condition fields with no matching column in currentList go to kk.
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 data in currentList.__nec6e1c77fb34b500939e1aa0())
                             {
                                 if (string.Equals(data.ytPx1Z(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                 {
@@ -598,10 +598,10 @@ namespace Pelvera.SPListX.Exporting
             string tempSite = string.Empty;
             try
             {
-                // The site key comes from drDtpZ when it exists, otherwise from KSsPu when ZLQ3L
+                // The site key comes from currentList when it exists, otherwise from KSsPu when ZLQ3L
                 // matches bg.aex(), otherwise empty.
-                if (drDtpZ != null)
-                    tempSite = drDtpZ.__na125081a0ea7a5c88b26f709();
+                if (currentList != null)
+                    tempSite = currentList.__na125081a0ea7a5c88b26f709();
                 else if (ZLQ3L == bg.aex())
                     tempSite = KSsPu;
                 else

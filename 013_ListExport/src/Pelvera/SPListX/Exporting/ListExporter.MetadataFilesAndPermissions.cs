@@ -150,7 +150,7 @@ namespace Pelvera.SPListX.Exporting
                     // Rebuilding the column set here also closes any open writer and disposes the
                     // previous column set. For that reason it must run before the writer is
                     // created below.
-                    CwoPMZ(drDtpZ, ref ColumnSet, false);
+                    CwoPMZ(currentList, ref ColumnSet, false);
                     hy = new Hashtable();
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.bqy)
                     {

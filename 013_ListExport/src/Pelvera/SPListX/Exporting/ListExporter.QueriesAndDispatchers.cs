@@ -197,8 +197,8 @@ namespace Pelvera.SPListX.Exporting
                 // This stores everything GetQueryString and Export need later. It must run before
                 // either of them.
                 tx = runnerCore;
-                drDtpZ = sourceList;
-                ppyWz = drDtpZ.KsvQaZ();
+                currentList = sourceList;
+                ppyWz = currentList.KsvQaZ();
                 tw = destinationUrl;
                 PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
 
@@ -292,7 +292,7 @@ namespace Pelvera.SPListX.Exporting
                             // bg.abk(). The first field found decides the default query. If
                             // neither exists, the query is left empty.
                             if (
-                                drDtpZ.__nec6e1c77fb34b500939e1aa0()
+                                currentList.__nec6e1c77fb34b500939e1aa0()
                                       .__ne4c57ab5376b93f4b1464415(bg.abi())
                                 != null
                             )
@@ -300,7 +300,7 @@ namespace Pelvera.SPListX.Exporting
                                 query.iNo03Z(bg.abj());
                             }
                             else if (
-                                drDtpZ.__nec6e1c77fb34b500939e1aa0()
+                                currentList.__nec6e1c77fb34b500939e1aa0()
                                       .__ne4c57ab5376b93f4b1464415(bg.abk())
                                 != null
                             )
@@ -418,7 +418,7 @@ namespace Pelvera.SPListX.Exporting
                         // From 2 up, it is built from several result values, including an integer
                         // that is parsed with the invariant culture.
                         if (
-                            (int)drDtpZ.KsvQaZ()
+                            (int)currentList.KsvQaZ()
                                   .__nb51a80b70327edd44be69cbd()
                                   .__n1c94c7bc37d47bde89cffede()
                             < 2
@@ -427,7 +427,7 @@ namespace Pelvera.SPListX.Exporting
                             // This may return null. That case is logged below, but it is not
                             // counted as a failure.
                             xmlNode
-                                = drDtpZ.__nb6187859d86067ddf0365e9c(
+                                = currentList.__nb6187859d86067ddf0365e9c(
                                       itemResult.yOvfbZ()
                                   );
                         }
@@ -436,7 +436,7 @@ namespace Pelvera.SPListX.Exporting
                             // int.Parse throws on empty or non-numeric text. The inner catch turns
                             // that into a failed item with code -11.
                             xmlNode
-                                = tx.drDtpZ
+                                = tx.currentList
                                     .__nfa66ca5b2f4facc246ff30ee(
                                         itemResult.Vr9RTZ(),
                                         itemResult.__n8de5f258ea26856270be522a(),
@@ -878,7 +878,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 // The list stored on the runner reached through zr is the one that is passed, not
                 // a local copy.
-                zr.qZeRRZ.nbI6w(zr.qZeRRZ.drDtpZ, y55asZ);
+                zr.qZeRRZ.nbI6w(zr.qZeRRZ.currentList, y55asZ);
             }
         }
 
@@ -886,7 +886,7 @@ namespace Pelvera.SPListX.Exporting
         {
             public void zt()
             {
-                qZeRRZ.nbI6w(qZeRRZ.drDtpZ, y55asZ);
+                qZeRRZ.nbI6w(qZeRRZ.currentList, y55asZ);
             }
         }
 
@@ -898,7 +898,7 @@ namespace Pelvera.SPListX.Exporting
                 // over.
                 qZeRRZ.jh = string.Empty;
 
-                return qZeRRZ.qb(qZeRRZ.drDtpZ, zu.__n75d6f53eed260574c386292f().ToString());
+                return qZeRRZ.qb(qZeRRZ.currentList, zu.__n75d6f53eed260574c386292f().ToString());
             }
         }
 
@@ -908,7 +908,7 @@ namespace Pelvera.SPListX.Exporting
             {
                 qZeRRZ.jh = string.Empty;
 
-                return qZeRRZ.qb(qZeRRZ.drDtpZ, zw.__n75d6f53eed260574c386292f().ToString());
+                return qZeRRZ.qb(qZeRRZ.currentList, zw.__n75d6f53eed260574c386292f().ToString());
             }
         }
 
@@ -946,7 +946,7 @@ namespace Pelvera.SPListX.Exporting
                 // The value comes from the row's column named by bg.aac(). ToString throws if that
                 // entry is null.
                 return qZeRRZ.qb(
-                    qZeRRZ.drDtpZ,
+                    qZeRRZ.currentList,
                     IKGNs.__n90d944290d5a871ef9c998ce()[bg.aac()].ToString()
                 );
             }

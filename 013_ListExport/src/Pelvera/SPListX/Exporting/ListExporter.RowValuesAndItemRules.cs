@@ -107,7 +107,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in currentList.__nec6e1c77fb34b500939e1aa0())
                             {
                                 // A field is matched to a column by display name, ignoring case.
                                 // Columns whose internal name is bg.г() are skipped.
@@ -120,12 +120,12 @@ namespace Pelvera.SPListX.Exporting
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
                                         // The text is read as UTC and kept in UTC. Then the offset
-                                        // drDtpZ.b3xyB() in minutes is subtracted before the date
+                                        // currentList.b3xyB() in minutes is subtracted before the date
                                         // is taken. Example: 00:30 UTC with an offset of 60
                                         // becomes 23:30, so the previous day's date is stored.
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
                                         {
-                                            qFzLeZ[columnName] = parsedDate.AddMinutes(-drDtpZ.b3xyB()).ToShortDateString();
+                                            qFzLeZ[columnName] = parsedDate.AddMinutes(-currentList.b3xyB()).ToShortDateString();
                                         }
                                         else
                                         {
@@ -258,7 +258,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in currentList.__nec6e1c77fb34b500939e1aa0())
                             {
                                 if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
                                 {
@@ -268,7 +268,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
                                         {
-                                            qFzLeZ[columnName] = parsedDate.AddMinutes(-drDtpZ.b3xyB()).ToShortDateString();
+                                            qFzLeZ[columnName] = parsedDate.AddMinutes(-currentList.b3xyB()).ToShortDateString();
                                         }
                                         else
                                         {
@@ -386,7 +386,7 @@ namespace Pelvera.SPListX.Exporting
 
                         foreach (FieldNameCollection field in hw.FieldNameCollection)
                         {
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in currentList.__nec6e1c77fb34b500939e1aa0())
                             {
                                 if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
                                 {
@@ -396,7 +396,7 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
                                         {
-                                            qFzLeZ[columnName] = parsedDate.AddMinutes(-drDtpZ.b3xyB()).ToShortDateString();
+                                            qFzLeZ[columnName] = parsedDate.AddMinutes(-currentList.b3xyB()).ToShortDateString();
                                         }
                                         else
                                         {
@@ -782,7 +782,7 @@ namespace Pelvera.SPListX.Exporting
                 // file may be created even when export is false.
                 if (iy.StartsWith(bg.apd(), StringComparison.InvariantCultureIgnoreCase))
                 {
-                    if (hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || !hw.FileOptions.ExportPhysicalFile || drDtpZ.__n44743630dc4ac83e8f128480() != 1)
+                    if (hw.FolderOptions.CreateTopLevelFolderForEmptyListItems || !hw.FileOptions.ExportPhysicalFile || currentList.__n44743630dc4ac83e8f128480() != 1)
                     {
                         // The package folder is only created once. MYron records that it was
                         // created here.

@@ -55,9 +55,9 @@ namespace Pelvera.SPListX.Exporting
                         if (string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bgn(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase)
                             || string.Equals(rule.SubRules.InternalName, bg.abi(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
                             {
-                                modifiedByName = drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).ytPx1Z();
+                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).ytPx1Z();
                             }
                             // modifiedByName is declared outside the loop. If the lookup returns
                             // null, DisplayName gets the value found for an earlier rule, or an
@@ -66,7 +66,7 @@ namespace Pelvera.SPListX.Exporting
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                         {
 
                             if (string.Equals(field.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -203,7 +203,7 @@ namespace Pelvera.SPListX.Exporting
                         // On a SharePoint 2010 site a rule whose field cannot be found is treated
                         // as found. No missing-field message is logged and umLokZ is not cleared
                         // for it.
-                        if (!fieldFound && drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+                        if (!fieldFound && currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
                         {
                             fieldFound = true;
                         }
@@ -218,13 +218,13 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 missingFields = rule.SubRules.DisplayName;
                                 hl = bg.bhm() + missingFields + bg.bhj();
-                                lj = bg.bhk() + drDtpZ.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
                             }
                             else
                             {
                                 missingFields += bg.ы() + rule.SubRules.DisplayName;
                                 hl = bg.bhi() + missingFields + bg.bhn();
-                                lj = bg.bhk() + drDtpZ.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
                             }
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhl(), hl);
                         }
@@ -277,15 +277,15 @@ namespace Pelvera.SPListX.Exporting
                         if (string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bgn(), StringComparison.InvariantCultureIgnoreCase) || string.Equals(rule.SubRules.DisplayName, bg.bcg(), StringComparison.InvariantCultureIgnoreCase)
                             || string.Equals(rule.SubRules.InternalName, bg.abi(), StringComparison.InvariantCultureIgnoreCase))
                         {
-                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
                             {
-                                modifiedByName = drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).ytPx1Z();
+                                modifiedByName = currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()).ytPx1Z();
                             }
                             rule.SubRules.DisplayName = modifiedByName;
                         }
 
                         fieldFound = false;
-                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                        foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in currentList.__nec6e1c77fb34b500939e1aa0())
                         {
 
                             if (string.Equals(field.ytPx1Z(), rule.SubRules.DisplayName, StringComparison.InvariantCultureIgnoreCase))
@@ -412,7 +412,7 @@ namespace Pelvera.SPListX.Exporting
                                 break;
                             }
                         }
-                        if (!fieldFound && drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
+                        if (!fieldFound && currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePoint2010)
                         {
                             fieldFound = true;
                         }
@@ -425,13 +425,13 @@ namespace Pelvera.SPListX.Exporting
                                 missingFields = rule.SubRules.DisplayName;
                                 
                                 hl = bg.bhi()  + missingFields + bg.bhj();
-                                lj = bg.bhk() + drDtpZ.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
                             }
                             else
                             {
                                 missingFields += bg.ы() + rule.SubRules.DisplayName; 
                                 hl = bg.bhi() +  missingFields + bg.bhj();
-                                lj = bg.bhk() + drDtpZ.__na125081a0ea7a5c88b26f709() + bg.ο();
+                                lj = bg.bhk() + currentList.__na125081a0ea7a5c88b26f709() + bg.ο();
                             }
                             __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bhh(), hl);
                         }

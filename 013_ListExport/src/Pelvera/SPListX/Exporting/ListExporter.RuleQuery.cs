@@ -155,7 +155,7 @@ namespace Pelvera.SPListX.Exporting
                                                 LvXWP1.j11KO(),
                                                 listItem.__nec31e2e846f4e2cb86c22a5f(),
                                                 listItem.__ned76a147cf16d62b2203956f(),
-                                                drDtpZ.__n44743630dc4ac83e8f128480(),
+                                                currentList.__n44743630dc4ac83e8f128480(),
                                                 listItem.__nd8854e557838932bfe799d76().BUxcp3().__n6d0352feec1cf4c654fa2ad2(),
                                                 0
                                             );
@@ -167,19 +167,19 @@ namespace Pelvera.SPListX.Exporting
 
                                 fileCreationReponse = true;
                                 dp = listItem.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709();
-                                __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 recurrenceData = drDtpZ.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(listItem.__na9ab47c819acd40444456dc7());
+                                __n9571a7e38acef1757c493517.__n7ee1a7871327b337b99ac1f2 recurrenceData = currentList.__nbdad10256f4eaa36bf307de3().__ne4c57ab5376b93f4b1464415(listItem.__na9ab47c819acd40444456dc7());
                                 // status1 starts false, and only a value of 0 here sets it to
                                 // true. A value of 1, in either sub-case, and any other value
                                 // leave it false, so those items take the metadata-file path
                                 // instead of jZmJJZ.
-                                if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                                if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
-                                    if (recurrenceData != null && !recurrenceData.xRXJGZ.Equals(be.atu(), StringComparison.InvariantCultureIgnoreCase) && drDtpZ.__ne8c9393ff2519c6b3e0ef511())
+                                    if (recurrenceData != null && !recurrenceData.xRXJGZ.Equals(be.atu(), StringComparison.InvariantCultureIgnoreCase) && currentList.__ne8c9393ff2519c6b3e0ef511())
                                     {
                                         status1 = false;
                                     }
                                 }
-                                else if (drDtpZ.__n44743630dc4ac83e8f128480() == 0)
+                                else if (currentList.__n44743630dc4ac83e8f128480() == 0)
                                 {
                                     status1 = true;
                                 }
@@ -383,12 +383,12 @@ namespace Pelvera.SPListX.Exporting
                                 try
                                 {
                                     fileCreationReponse = false;
-                                    // The subfolder branch needs the list count from drDtpZ to be
+                                    // The subfolder branch needs the list count from currentList to be
                                     // above zero, or CreateTopLevelFolderForEmptyListItems. It
                                     // also needs a view export of a version with a non-empty id.
                                     // Otherwise status is simply set true and saveDirectory is
                                     // left unchanged.
-                                    if (drDtpZ.__nca6afaa0bee23aa7b51b4e07() > 0 || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems)
+                                    if (currentList.__nca6afaa0bee23aa7b51b4e07() > 0 || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                                     {
                                         if (isViewItemsExport && id != Guid.Empty)
                                         {
@@ -593,9 +593,9 @@ namespace Pelvera.SPListX.Exporting
                     if (!hc.FolderOptions.ImportFolderStructureOnly && bnl)
                     {
                         // Two item-request blocks follow with the same steps. They differ only in
-                        // the request type parameter, t here and p below, and in which drDtpZ
+                        // the request type parameter, t here and p below, and in which currentList
                         // value (not 1 versus exactly 1) selects them.
-                        if (checkFolderPermissions && drDtpZ.__n44743630dc4ac83e8f128480() != 1 && umLokZ == true)
+                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() != 1 && umLokZ == true)
                         {
                             ListCollector<t> itemsRequest = null;
                             dm = be.auj();
@@ -630,18 +630,18 @@ namespace Pelvera.SPListX.Exporting
                                 clImz = be.ajz();
                             }
 
-                            // On an SP2007 site the rule query is dropped unless the drDtpZ type
+                            // On an SP2007 site the rule query is dropped unless the currentList type
                             // value is 101, so every item is requested unfiltered.
-                            if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
-                                && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101)
+                            if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                                && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                             {
                                 clImz = String.Empty;
                                 ga = false;
                             }
                             try
                             {
-                                itemsRequest = new ListCollector<t>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
-                                    drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
+                                itemsRequest = new ListCollector<t>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                    currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, itemsRequest, false);
                             }
                             catch (Exception exc)
@@ -664,7 +664,7 @@ namespace Pelvera.SPListX.Exporting
                     }
                     if (!hc.FolderOptions.ImportFolderStructureOnly && bnl)
                     {
-                        if (checkFolderPermissions && drDtpZ.__n44743630dc4ac83e8f128480() == 1 && umLokZ == true)
+                        if (checkFolderPermissions && currentList.__n44743630dc4ac83e8f128480() == 1 && umLokZ == true)
                         {
                             ListCollector<p> userItemsRequest = null;
                             dm = be.aum();
@@ -692,27 +692,27 @@ namespace Pelvera.SPListX.Exporting
                                 clImz = be.ajz();
                             }
 
-                            if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
-                                && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101)
+                            if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                                && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                             {
                                 clImz = String.Empty;
                                 ga = false;
                             }
                             try
                             {
-                                userItemsRequest = new ListCollector<p>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
-                                    drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
+                                userItemsRequest = new ListCollector<p>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                    currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, string.Empty);
                                 hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.ListItems, userItemsRequest, false);
                             }
                             catch (System.Web.Services.Protocols.SoapException e)
                             {
                                 // SoapException is caught separately so the log gets its Detail
                                 // text and not just the generic message.
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { e.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             catch (Exception exc)
                             {
-                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                                __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.auo(), new object[] { exc.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                             }
                             finally
                             {
@@ -767,25 +767,25 @@ namespace Pelvera.SPListX.Exporting
                             clImz = be.ajl();
                         }
 
-                        if (drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
-                            && drDtpZ.__nc70b9b68fafe49b265fd7b7b() != 101)
+                        if (currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == Pelvera.SharePoint.Remoting.SPVersionFamily.SP2007
+                            && currentList.__nc70b9b68fafe49b265fd7b7b() != 101)
                         {
                             clImz = String.Empty;
                             fz = false;
                         }
                         try
                         {
-                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
-                                drDtpZ.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
+                            foldersRequest = new ListCollector<FilesAndFoldersHandler>(this, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory,
+                                currentList.__n75d6f53eed260574c386292f(), listItemHasFolderStructureInformationFlag, folderLevel, createFolderStructureAction.g1ReX());
                             hb.__n0b962b8715ea7f0ad902a6ee(Pelvera.SharePoint.Remoting.RequestManagement.RequestType.Folders, foldersRequest, false);
                         }
                         catch (System.Web.Services.Protocols.SoapException e)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { e.Detail.InnerText, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         catch (Exception exc)
                         {
-                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                            __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aur(), new object[] { exc.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                         }
                         finally
                         {
@@ -801,7 +801,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aus(), new object[] { exc.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
             finally
@@ -826,7 +826,7 @@ namespace Pelvera.SPListX.Exporting
                 }
                 catch (Exception exc)
                 {
-                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
+                    __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(be.ags(), be.aut(), new object[] { exc.Message, currentList.KsvQaZ().__n35486bd99d56c30be7b46863(), listRootFolderPath, saveDirectory });
                 }
             }
 
@@ -1090,7 +1090,7 @@ namespace Pelvera.SPListX.Exporting
         }
 
         /// <summary>
-        /// Shifts the value back by drDtpZ.b3xyB() minutes and keeps only the date part. For
+        /// Shifts the value back by currentList.b3xyB() minutes and keeps only the date part. For
         /// example, 02:00 with an offset of 180 becomes 23:00 on the previous day, and the result
         /// is midnight of that previous day. A negative offset moves the value forward. If the
         /// shift falls outside the DateTime range, the exception is logged and DateTime.MinValue is
@@ -1100,7 +1100,7 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                return value.AddMinutes(-drDtpZ.b3xyB()).Date;
+                return value.AddMinutes(-currentList.b3xyB()).Date;
             }
             catch (Exception exc)
             {

@@ -32,9 +32,9 @@ namespace Pelvera.SPListX.Exporting
                 // The key used to decide between a new row and an update comes from the current
                 // list object when one is loaded, from the item path in search mode, and is empty
                 // otherwise.
-                if (drDtpZ != null)
+                if (currentList != null)
                 {
-                    stringFieldValue = drDtpZ.__na125081a0ea7a5c88b26f709();
+                    stringFieldValue = currentList.__na125081a0ea7a5c88b26f709();
                 }
                 else if (ZLQ3L == b.ar.bam())
                 {
@@ -695,7 +695,7 @@ namespace Pelvera.SPListX.Exporting
                                         // earlier status is kept with the ajp suffix.
                                         if (fk == 0)
                                         {
-                                            drDtpZ = null;
+                                            currentList = null;
                                             bWxRE = 1;
                                             string trackStatus = string.Empty;
                                             if (string.IsNullOrEmpty(ec))
@@ -837,7 +837,7 @@ namespace Pelvera.SPListX.Exporting
                                     // the last loaded list.
                                     if (remoteObject == null || remoteObjectType == RemoteObjectType.Web)
                                     {
-                                        listName = drDtpZ == null ? string.Empty : drDtpZ.__n146b601a6eddf6b8feebfbba().__na125081a0ea7a5c88b26f709();
+                                        listName = currentList == null ? string.Empty : currentList.__n146b601a6eddf6b8feebfbba().__na125081a0ea7a5c88b26f709();
                                         url = xmw2z == b.ar.aab() ? b.ar.bao() : xmw2z;
                                         eo = b.ar.acw();
                                         bWxRE = -700;
@@ -863,10 +863,10 @@ namespace Pelvera.SPListX.Exporting
                                         // The previous objects are disposed before they are
                                         // replaced, so only the current list's remote objects stay
                                         // open.
-                                        if (drDtpZ != null)
+                                        if (currentList != null)
                                         {
-                                            drDtpZ.Dispose();
-                                            drDtpZ = null;
+                                            currentList.Dispose();
+                                            currentList = null;
                                         }
 
                                         if (remoteObjectType == RemoteObjectType.List)
@@ -887,35 +887,35 @@ namespace Pelvera.SPListX.Exporting
 
                                             if (remoteObjectType == RemoteObjectType.RecycleBin)
                                             {
-                                                drDtpZ = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
-                                                ppyWz = drDtpZ.KsvQaZ();
+                                                currentList = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
+                                                ppyWz = currentList.KsvQaZ();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.Folder)
                                             {
                                                 __n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a folder = (__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a)remoteObject;
-                                                drDtpZ = folder.xmaZdZ();
-                                                ppyWz = drDtpZ.KsvQaZ();
+                                                currentList = folder.xmaZdZ();
+                                                ppyWz = currentList.KsvQaZ();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.File)
                                             {
                                                 __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a file = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)remoteObject;
-                                                drDtpZ = file.xmaZdZ();
-                                                ppyWz = drDtpZ.KsvQaZ();
+                                                currentList = file.xmaZdZ();
+                                                ppyWz = currentList.KsvQaZ();
                                             }
                                             else if (remoteObjectType == RemoteObjectType.DocumentSetVersion)
                                             {
                                                 __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b documentSetVersion = (__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b)remoteObject;
-                                                drDtpZ = documentSetVersion.xmaZdZ();
-                                                ppyWz = drDtpZ.KsvQaZ();
+                                                currentList = documentSetVersion.xmaZdZ();
+                                                ppyWz = currentList.KsvQaZ();
                                             }
 
-                                            // drDtpZ is null here when the object type is none of
+                                            // currentList is null here when the object type is none of
                                             // the four handled ones; that case is recorded as -700
                                             // and the item is skipped.
-                                            if (drDtpZ != null)
+                                            if (currentList != null)
                                             {
-                                                CwoPMZ(drDtpZ, ref ColumnSet, true);
-                                                listName = drDtpZ.__na125081a0ea7a5c88b26f709();
+                                                CwoPMZ(currentList, ref ColumnSet, true);
+                                                listName = currentList.__na125081a0ea7a5c88b26f709();
 
                                                 if (fz.ListRuleSettings.ApplyExportCondition ||
                                                     fz.FolderRuleSettings.ApplyExportCondition ||
@@ -953,13 +953,13 @@ namespace Pelvera.SPListX.Exporting
                                 // With a loaded list, the list-level export runs and may stop the
                                 // whole loop. Otherwise the list object is exported as a document
                                 // set when it has a non-empty set id, or as a plain list.
-                                if (drDtpZ != null)
+                                if (currentList != null)
                                 {
                                     jwXnRZ();
-                                    iRmysZ = drDtpZ.__nec6e1c77fb34b500939e1aa0();
-                                    b.x.jYmgP = drDtpZ.b3xyB();
-                                    b.x.baf = drDtpZ.__n44743630dc4ac83e8f128480();
-                                    b.x.bae = drDtpZ.KsvQaZ();
+                                    iRmysZ = currentList.__nec6e1c77fb34b500939e1aa0();
+                                    b.x.jYmgP = currentList.b3xyB();
+                                    b.x.baf = currentList.__n44743630dc4ac83e8f128480();
+                                    b.x.bae = currentList.KsvQaZ();
                                     if (jk(filterParam) == ProcessState.Break)
                                     {
                                         break;

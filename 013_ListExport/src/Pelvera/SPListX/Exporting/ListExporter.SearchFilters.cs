@@ -251,7 +251,7 @@ namespace Pelvera.SPListX.Exporting
                 // Shifts the date by the offset returned from b3xyB, counted in minutes, and drops
                 // the time of day. For example, an offset of 300 turns 10 Jan 02:00 into 9 Jan. An
                 // overflow past the DateTime range returns MinValue.
-                localDate = date.AddMinutes(0 - drDtpZ.b3xyB()).Date;
+                localDate = date.AddMinutes(0 - currentList.b3xyB()).Date;
             }
             catch (System.Exception ex)
             {

@@ -57,8 +57,8 @@ namespace Pelvera.SPListX.Exporting
                         try
                         {
                             sitePath = rk(contentType);
-                            drDtpZ = listInfo;
-                            if (drDtpZ != null)
+                            currentList = listInfo;
+                            if (currentList != null)
                             {
                                 writtenFileName = string.Empty;
                                 li = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
@@ -134,7 +134,7 @@ namespace Pelvera.SPListX.Exporting
             return ListExporter.ProcessState.None;
         }
         /// <summary>
-        /// Exports the site held in drDtpZ according to the type its URL resolves to, and records
+        /// Exports the site held in currentList according to the type its URL resolves to, and records
         /// the outcome in mh. It returns Break only on cancellation or the evaluation limit.
         /// Exceptions are logged and give None.
         /// </summary>
@@ -142,12 +142,12 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                rg(drDtpZ);
+                rg(currentList);
                 XqWYD();
                 lm = true;
                 // re() runs only when no URL is stored yet or the stored one differs from this
                 // site's URL.
-                if (TBRI1Z == null || TBRI1Z != drDtpZ.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
                     re();
                 if (ZLQ3L == bg.atz() || ZLQ3L == bg.aua() || ZLQ3L == bg.aex())
                 {
@@ -156,7 +156,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
                     RemoteObjectType objectType = default(RemoteObjectType);
                     // The remote type reported through objectType chooses which branch below runs.
-                    object remoteObject = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object remoteObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     __na20a411797ef57c2117596ae.__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.aen(), bg.bam(), objectType.ToString());
                     if (objectType == RemoteObjectType.SPWeb)
@@ -169,16 +169,16 @@ namespace Pelvera.SPListX.Exporting
                         kv = bg.ψ();
                         lg = true;
                         XewKZ = 0;
-                        if (nv(drDtpZ))
+                        if (nv(currentList))
                         {
                             // Skipping the root URL length plus one also drops the separator after
                             // the root. With a 20 character root, the relative path starts at
                             // index 21.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
-                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.__na125081a0ea7a5c88b26f709();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -209,13 +209,13 @@ namespace Pelvera.SPListX.Exporting
                         XewKZ = 0;
                         if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
-                        if (nv(drDtpZ))
+                        if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
-                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.__na125081a0ea7a5c88b26f709();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         E1WXf = KSsPu;
-                        kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = folderPath;
                         bWxRE = 0;
                         xmw2z = "";
@@ -263,7 +263,7 @@ namespace Pelvera.SPListX.Exporting
                         // still computed below.
                         if (bqj == true)
                         {
-                            if (nv(drDtpZ))
+                            if (nv(currentList))
                             {
                                 oz(ia, folderName, (double)1, remoteObject, Guid.Empty, string.Empty);
                             }
@@ -305,7 +305,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         E1WXf = KSsPu;
-                        kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = itemPath;
                         bWxRE = 0;
                         xmw2z = "";
@@ -314,7 +314,7 @@ namespace Pelvera.SPListX.Exporting
                         MB3y8Z = sitePath;
                         if (bqj == true)
                         {
-                            if (nv(drDtpZ))
+                            if (nv(currentList))
                             {
                                 jZmJJZ(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
                             }
@@ -390,10 +390,10 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                rg(drDtpZ);
+                rg(currentList);
                 XqWYD();
                 lm = true;
-                if (TBRI1Z == null || TBRI1Z != drDtpZ.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
                     re();
                 if (ZLQ3L != null && ZLQ3L == bg.aex())
                 {
@@ -411,7 +411,7 @@ namespace Pelvera.SPListX.Exporting
                     // up here by URL.
                     if (objectType == default(RemoteObjectType))
                     {
-                        remoteObject = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                        remoteObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
                     }
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
                     // Shallow enumeration, or any type ordered below SPWeb, selects afv. Folder
@@ -443,13 +443,13 @@ namespace Pelvera.SPListX.Exporting
                         bqp = 0;
                         __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 web = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)remoteObject;
                         KSsPu = web.__na125081a0ea7a5c88b26f709();
-                        if (nv(drDtpZ))
+                        if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
-                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.__na125081a0ea7a5c88b26f709();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -473,13 +473,13 @@ namespace Pelvera.SPListX.Exporting
                         KSsPu = list.__na125081a0ea7a5c88b26f709();
                         if (hw.FolderMetadataRules.Count == 1) //if only one rule available Global condition will not be considered
                             hw.FolderRuleSettings.ExportIfRuleSatisfied = true;
-                        if (nv(drDtpZ))
+                        if (nv(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
+                            sHOnLZ(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1), ia, hw.FolderOptions.CreateRootFolder, (double)1, remoteObject, sitePath);
                         }
                         else
                         {
-                            kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            kt = currentList.__na125081a0ea7a5c88b26f709();
                             ku = string.Empty;
                             lm = false;
                             kx = bg.ape();
@@ -512,7 +512,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         E1WXf = KSsPu;
-                        kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = folderPath;
                         bWxRE = 0;
                         xmw2z = "";
@@ -520,7 +520,7 @@ namespace Pelvera.SPListX.Exporting
                         kx = "";
                         if (bqj == true)
                         {
-                            if (nv(drDtpZ))
+                            if (nv(currentList))
                             {
                                 oz(ia, folderName, (double)1, remoteObject, Guid.Empty, string.Empty);
                             }
@@ -562,7 +562,7 @@ namespace Pelvera.SPListX.Exporting
                             a.l.lDpGfZ(ia);
                         }
                         E1WXf = KSsPu;
-                        kt = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        kt = currentList.__na125081a0ea7a5c88b26f709();
                         ku = itemPath;
                         bWxRE = 0;
                         xmw2z = "";
@@ -570,7 +570,7 @@ namespace Pelvera.SPListX.Exporting
                         kx = "";
                         if (bqj == true)
                         {
-                            if (nv(drDtpZ))
+                            if (nv(currentList))
                             {
                                 jZmJJZ(ia, itemName, (double)1, remoteObject, false, Guid.Empty);
                             }
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (isClosed == false)
                         {
-                            rg(drDtpZ);
+                            rg(currentList);
                             XqWYD();
                             ri();
                             rj();
@@ -685,10 +685,10 @@ namespace Pelvera.SPListX.Exporting
                 }
                 // The site object is disposed last, because the status steps in the finally block
                 // above still use it.
-                if (drDtpZ != null)
+                if (currentList != null)
                 {
-                    drDtpZ.Dispose();
-                    drDtpZ = null;
+                    currentList.Dispose();
+                    currentList = null;
                 }
             }
             catch (Exception ex)

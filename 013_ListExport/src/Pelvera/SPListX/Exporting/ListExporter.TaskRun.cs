@@ -46,12 +46,12 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                iy(drDtpZ);
+                iy(currentList);
                 XqWYD();
                 er = true;
-                // iw is re-run when TBRI1Z was never set or no longer matches drDtpZ's current
+                // iw is re-run when TBRI1Z was never set or no longer matches currentList's current
                 // value, so cached state follows the active connection.
-                if (TBRI1Z == null || TBRI1Z != drDtpZ.__na125081a0ea7a5c88b26f709())
+                if (TBRI1Z == null || TBRI1Z != currentList.__na125081a0ea7a5c88b26f709())
                 {
                     iw();
                 }
@@ -71,7 +71,7 @@ namespace Pelvera.SPListX.Exporting
                     Lrplb();
 
                     RemoteObjectType objectType = (RemoteObjectType)0;
-                    object requestObject = drDtpZ.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
+                    object requestObject = currentList.KsvQaZ().__n86160922911807d518cf89cb(KSsPu, ref objectType);
 
                     TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
@@ -109,19 +109,19 @@ namespace Pelvera.SPListX.Exporting
                         var eListManager = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)requestObject;
                         KSsPu = eListManager.__na125081a0ea7a5c88b26f709();
 
-                        if (lo(drDtpZ))
+                        if (lo(currentList))
                         {
                             // The Substring removes the root prefix and the one separator
                             // character after it. With a prefix of length 20, the relative path
                             // starts at index 21. When KSsPu is no longer than the prefix, the
                             // relative path is empty.
-                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)),
+                            sHOnLZ(KSsPu.Substring(Math.Min(KSsPu.Length, currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1)),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
                         else
                         {
-                            dy = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            dy = currentList.__na125081a0ea7a5c88b26f709();
                             dz = "";
                             er = false;
                             ec = b.ar.wi();
@@ -149,15 +149,15 @@ namespace Pelvera.SPListX.Exporting
                         var eListViewManager = (__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a)requestObject;
                         KSsPu = eListViewManager.__na125081a0ea7a5c88b26f709();
 
-                        if (lo(drDtpZ))
+                        if (lo(currentList))
                         {
-                            sHOnLZ(KSsPu.Substring(drDtpZ.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1),
+                            sHOnLZ(KSsPu.Substring(currentList.KsvQaZ().__n35486bd99d56c30be7b46863().Length + 1),
                                 gc, fz.FolderOptions.CreateRootFolder,
                                 1, requestObject, RootFolder);
                         }
                         else
                         {
-                            dy = drDtpZ.__na125081a0ea7a5c88b26f709();
+                            dy = currentList.__na125081a0ea7a5c88b26f709();
                             dz = "";
                             er = false;
                             ec = b.ar.wi();
@@ -190,7 +190,7 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         E1WXf = KSsPu;
-                        dy = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        dy = currentList.__na125081a0ea7a5c88b26f709();
                         dz = rootFolder;
                         bWxRE = 0;
                         xmw2z = "";
@@ -199,7 +199,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (azy)
                         {
-                            if (lo(drDtpZ))
+                            if (lo(currentList))
                             {
                                 jv(gc, enteredFolder, 1, requestObject, System.Guid.Empty);
                             }
@@ -242,7 +242,7 @@ namespace Pelvera.SPListX.Exporting
                         azs = 0;
 
                         E1WXf = KSsPu;
-                        dy = drDtpZ.__na125081a0ea7a5c88b26f709();
+                        dy = currentList.__na125081a0ea7a5c88b26f709();
                         dz = rootFolder;
                         bWxRE = 0;
                         xmw2z = "";
@@ -251,7 +251,7 @@ namespace Pelvera.SPListX.Exporting
 
                         if (azy)
                         {
-                            if (lo(drDtpZ))
+                            if (lo(currentList))
                             {
                                 jZmJJZ(gc, enteredFile, 1, requestObject, false, System.Guid.Empty);
                             }
@@ -323,8 +323,8 @@ namespace Pelvera.SPListX.Exporting
 
         /// <summary>
         /// Closes output files and connections, then downgrades the result when errors were
-        /// counted. The metadata writer must be closed before drDtpZ is disposed, because the
-        /// recovery path in finally still reads drDtpZ.
+        /// counted. The metadata writer must be closed before currentList is disposed, because the
+        /// recovery path in finally still reads currentList.
         /// </summary>
         internal override void __n62b29913badc1e235d352426()
         {
@@ -365,7 +365,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         if (isExceptionOccurred)
                         {
-                            iy(drDtpZ);
+                            iy(currentList);
                             XqWYD();
                             ja();
                             jb();
@@ -383,10 +383,10 @@ namespace Pelvera.SPListX.Exporting
                     kp();
                 }
 
-                if ((object)drDtpZ != null)
+                if ((object)currentList != null)
                 {
-                    drDtpZ.Dispose();
-                    drDtpZ = null;
+                    currentList.Dispose();
+                    currentList = null;
                 }
             }
             catch (Exception ex)
@@ -716,8 +716,8 @@ namespace Pelvera.SPListX.Exporting
             }
             else
             {
-                // With no view, ColumnSet is refreshed from drDtpZ before its fields are read.
-                CwoPMZ(drDtpZ, ref ColumnSet, false);
+                // With no view, ColumnSet is refreshed from currentList before its fields are read.
+                CwoPMZ(currentList, ref ColumnSet, false);
 
                 gb = new Hashtable();
                 foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in ColumnSet.azk)

@@ -176,13 +176,13 @@ namespace Pelvera.SPListX.Exporting
 						td.TaskRunnerEventSource.__n41967ed5386bbc900e9d3e90(false);
 
 						// Get spListItem
-						if ((int)drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
 						{
-							listItem = drDtpZ.FFk8VZ(itemResult.yOvfbZ());
+							listItem = currentList.FFk8VZ(itemResult.yOvfbZ());
 						}
 						else
 						{
-							listItem = drDtpZ.r0cFN(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
+							listItem = currentList.r0cFN(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
 						}
 						if (listItem.__ncaf97de34d89f8a7e0b0c006())
 						{
@@ -263,11 +263,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Without a view or a filter, the field named by abi is preferred over
                             // abk; with neither field the query is empty.
-                            if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+                            if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
                             {
                                 query.iNo03Z(bg.abj());
                             }
-                            else if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
+                            else if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
                             {
                                 query.iNo03Z(bg.abl());
                             }
@@ -304,8 +304,8 @@ namespace Pelvera.SPListX.Exporting
 			{
 				
 				td = runnerCore;
-				drDtpZ = sourceList;
-				ppyWz = drDtpZ.KsvQaZ();
+				currentList = sourceList;
+				ppyWz = currentList.KsvQaZ();
 				G5yZ2 = destinationUrl;
 				QhSTl = parentENodePath;
 
@@ -445,7 +445,7 @@ namespace Pelvera.SPListX.Exporting
 				PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
 				QhSTl = parentENodePath;
 				ppyWz = tj.ppyWz;
-				drDtpZ = tj.drDtpZ;
+				currentList = tj.currentList;
 				if (view != null)
 				{
 					NR0vx = view.__n75d6f53eed260574c386292f();
@@ -490,11 +490,11 @@ namespace Pelvera.SPListX.Exporting
 						
 						if (string.IsNullOrEmpty(bIbmf))
 						{
-							if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
+							if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abi()) != null)
 							{
 								query.iNo03Z(bg.aed());
 							}
-							else if (drDtpZ.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
+							else if (currentList.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(bg.abk()) != null)
 							{
 								query.iNo03Z(bg.abl());
 							}
@@ -552,13 +552,13 @@ namespace Pelvera.SPListX.Exporting
 					try
 					{
 						// Get spFolderItem
-						if ((int)drDtpZ.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
+						if ((int)currentList.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() < 2)
 						{
-							foldeListItemr = drDtpZ.Ifpm9(itemResult.yOvfbZ());
+							foldeListItemr = currentList.Ifpm9(itemResult.yOvfbZ());
 						}
 						else
 						{
-							foldeListItemr = drDtpZ.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
+							foldeListItemr = currentList.__n605f9407d1c0af6311c4b237(itemResult.Vr9RTZ(), itemResult.__n8de5f258ea26856270be522a(), itemResult.__nf457fafc7f1021add2ce0ef8(), itemResult.__n314288376d006b03f9e8c2b5());
 						}
 						if (null != foldeListItemr && foldeListItemr.__ncaf97de34d89f8a7e0b0c006())
 						{

@@ -20,7 +20,7 @@ namespace App.Sharepoint.Export
             this.listTitle = string.Empty;
             this.ahx = exporter;
             this.apiContext = context;
-            this.drDtpZ = options;
+            this.currentList = options;
             this.listTitle = title;
             this.target = target;
         }
@@ -34,7 +34,7 @@ namespace App.Sharepoint.Export
             try
             {
                 ExportTasks.ExportContext context = new ExportTasks.ExportContext();
-                context.qs = this.drDtpZ;
+                context.qs = this.currentList;
                 context.title = this.listTitle;
                 context.definition = this.target;
                 // The resolved info has to be on the context before the context is handed on, so
@@ -54,12 +54,12 @@ namespace App.Sharepoint.Export
             {
                 // When no metadata rules apply, nothing is exported and the method returns without
                 // logging.
-                if (await this.ahx.HasMetadataRulesAsync(this.drDtpZ))
+                if (await this.ahx.HasMetadataRulesAsync(this.currentList))
                 {
                     // The metadata step is awaited to completion before the queue item is
                     // processed, so the rules are in place before export starts.
-                    await this.ahx.cru.ow(new ExportTasks.MetadataExporter(this.ahx, this.drDtpZ)).ConfigureAwait(false);
-                    ExportTasks.ExportContext context = new ExportTasks.ExportContext() { qs = this.drDtpZ, title = this.listTitle, definition = this.target };
+                    await this.ahx.cru.ow(new ExportTasks.MetadataExporter(this.ahx, this.currentList)).ConfigureAwait(false);
+                    ExportTasks.ExportContext context = new ExportTasks.ExportContext() { qs = this.currentList, title = this.listTitle, definition = this.target };
                     await this.ahx.ProcessQueueItemAsync(context);
                 }
             }

@@ -747,7 +747,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
             {
                 // The object returned here is not set anywhere in this file, so it can be null.
                 // Dispose disposes it and sets it to null.
-                return drDtpZ;
+                return currentList;
             }
 
         }
@@ -893,7 +893,7 @@ namespace Pelvera.DocKIT.AllList.Updating.Execution
         {
             // Each object is null-checked and then set to null after it is disposed, so calling
             // Dispose a second time does nothing to them.
-            if (drDtpZ != null) { drDtpZ.Dispose(); drDtpZ = null; }
+            if (currentList != null) { currentList.Dispose(); currentList = null; }
             if (qw != null) { qw.Dispose(); qw = null; }
             qy = null;
             qz = null;
