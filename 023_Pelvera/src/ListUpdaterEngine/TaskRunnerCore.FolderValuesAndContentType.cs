@@ -252,7 +252,7 @@ namespace ListUpdaterEngine
 
 								AccountNameParser accountParser = new AccountNameParser();
 
-								string domainName = accountParser.quDruZ(sourceValue), userName = accountParser.umsqI(sourceValue);
+								string domainName = accountParser.GetDomainName(sourceValue), userName = accountParser.umsqI(sourceValue);
 
 								foreach (MappingDomains domainMapping in domainsList)
 								{
@@ -333,11 +333,11 @@ namespace ListUpdaterEngine
 							// is returned.
 							if (gu.xRXJGZ.StartsWith(b.y.adr(), StringComparison.InvariantCultureIgnoreCase))
 							{
-								gs.bbi.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
+								gs.bbi.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref fieldValue, ref fieldText, false);
 
 								item.__n0dbb4f2970696647f5a04bd4(gs.bbi.d6vDpZ(), fieldValue);
 
-								gs.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref fieldValue, ref fieldText, false);
+								gs.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref fieldValue, ref fieldText, false);
 
 								item.__n0dbb4f2970696647f5a04bd4(gs.BtwH3Z.d6vDpZ(), fieldValue);
 								break;
@@ -370,15 +370,15 @@ namespace ListUpdaterEngine
 
 		private void mu(ItemReference reference)
 		{
-			qnBPAZ = string.Empty;
-			AXP7rZ = string.Empty;
+			listTemplateId = string.Empty;
+			listBaseType = string.Empty;
 
 			try
 			{
 				if (reference != null)
 				{
-					qnBPAZ = reference.__nc70b9b68fafe49b265fd7b7b().ToString();
-					AXP7rZ = reference.__n44743630dc4ac83e8f128480().ToString();
+					listTemplateId = reference.__nc70b9b68fafe49b265fd7b7b().ToString();
+					listBaseType = reference.__n44743630dc4ac83e8f128480().ToString();
 				}
 			}
 			catch (Exception ex)

@@ -83,11 +83,11 @@ namespace ListUpdaterEngine
                         if (ga != string.Empty)
                         {
                             DataRow[] rows;
-                            // qyHdm picks the alternate expression xG2kgZ, but both choices still
+                            // qyHdm picks the alternate expression rowFilter, but both choices still
                             // depend on ga being non-empty.
                             if (qyHdm)
                             {
-                                rows = XDP31.Select(xG2kgZ);
+                                rows = XDP31.Select(rowFilter);
                             }
                             else
                             {
@@ -228,8 +228,8 @@ namespace ListUpdaterEngine
             ih = string.Empty;
             BP2AZ = string.Empty;
             PjDBl = string.Empty;
-            qnBPAZ = string.Empty;
-            AXP7rZ = string.Empty;
+            listTemplateId = string.Empty;
+            listBaseType = string.Empty;
             ii = b.y.acc();
             ij = b.y.acc();
             ik = string.Empty;
@@ -240,7 +240,7 @@ namespace ListUpdaterEngine
             ip = string.Empty;
             LzuhVZ = "";
             iq = "";
-            itg8QZ = "";
+            approvalStatusError = "";
             RHTEP = "";
             ir = "";
             C43qHZ = "";

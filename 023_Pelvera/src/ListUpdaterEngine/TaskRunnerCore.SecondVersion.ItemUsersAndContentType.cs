@@ -152,7 +152,7 @@ namespace ListUpdaterEngine
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
                             __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
-                            string domainName = accountParser.quDruZ(createdBy);
+                            string domainName = accountParser.GetDomainName(createdBy);
                             string userName = accountParser.umsqI(createdBy);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
                             {
@@ -348,7 +348,7 @@ namespace ListUpdaterEngine
                             System.Collections.Generic.List<Pelvera.DocKIT.Controls.MappingDomains> domainsList = this.da.PermissionsMapping.DomainsList;
                             string mappedAccount = string.Empty;
                             __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
-                            string domainName = accountParser.quDruZ(modifiedBy);
+                            string domainName = accountParser.GetDomainName(modifiedBy);
                             string userName = accountParser.umsqI(modifiedBy);
                             foreach (Pelvera.DocKIT.Controls.MappingDomains domainMapping in domainsList)
                             {
@@ -602,11 +602,11 @@ namespace ListUpdaterEngine
                                 // an error instead of looking further.
                                 if (this.gs.xRXJGZ.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    gq.ayd.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
-                                    // Folders write secondValue from each BAdatZ split, while
+                                    gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
+                                    // Folders write secondValue from each GetCompiledValue split, while
                                     // files write firstValue.
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.d6vDpZ(), secondValue);
-                                    gq.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
+                                    gq.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.d6vDpZ(), secondValue);
                                     break;
                                 }
@@ -627,9 +627,9 @@ namespace ListUpdaterEngine
                                 this.gs = contentType;
                                 if (!this.gs.xRXJGZ.StartsWith(a.y.act(), System.StringComparison.InvariantCultureIgnoreCase))
                                 {
-                                    gq.ayd.BAdatZ(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
+                                    gq.ayd.GetCompiledValue(contentType.__ne4a280d20f0fb19bff4121a7, ref firstValue, ref secondValue, false);
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.ayd.d6vDpZ(), firstValue);
-                                    gq.BtwH3Z.BAdatZ(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
+                                    gq.BtwH3Z.GetCompiledValue(contentType.xRXJGZ, ref firstValue, ref secondValue, false);
                                     itemUpdate.__n0dbb4f2970696647f5a04bd4(gq.BtwH3Z.d6vDpZ(), firstValue);
                                     break;
                                 }
@@ -739,7 +739,7 @@ namespace ListUpdaterEngine
             this.go = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
             eo = Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SPContentApprovalStatusType.Pending;
             ep = "";
-            itg8QZ = "";
+            approvalStatusError = "";
         }
         /// <summary>
         /// Reads dates, paths and the two user names from a list item. The defaults set first

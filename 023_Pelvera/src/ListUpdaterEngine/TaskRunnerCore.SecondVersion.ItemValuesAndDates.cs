@@ -15,7 +15,7 @@ namespace ListUpdaterEngine
         /// messages, or an empty string when there are none or the whole pass fails. The row
         /// argument is not read here; each value comes from the mapping's source name passed to ii.
         /// </summary>
-        private string B0GnYZ(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
+        private string BuildMappedValues(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, DataRow row, out bool updated, bool alternateColumns)
         {
             StringBuilder messages = new StringBuilder();
             updated = false;
@@ -245,7 +245,7 @@ namespace ListUpdaterEngine
                                             {
                                                 domainsList = da.PermissionsMapping.DomainsList;
                                                 accountParser = new __nd696e69bc17857f94b8e2375.__n487a8fe59e8a7d43a9f95f26();
-                                                domainName = accountParser.quDruZ(sourceUser);
+                                                domainName = accountParser.GetDomainName(sourceUser);
                                                 accountName = accountParser.umsqI(sourceUser);
                                                 // The domain rewrite starts again from the raw
                                                 // source entry, so a user mapping found above is

@@ -144,7 +144,7 @@ namespace ListUpdaterEngine
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
                                 var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                                string domainName = accountHelper.quDruZ(value);
+                                string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
                                 {
@@ -378,7 +378,7 @@ namespace ListUpdaterEngine
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
                                 var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                                string domainName = accountHelper.quDruZ(value);
+                                string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
                                 {
@@ -508,9 +508,9 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        // BAdatZ fills both outputValue, which is used for reporting, and
+                        // GetCompiledValue fills both outputValue, which is used for reporting, and
                         // fieldValue, which is stored.
-                        error = field.BAdatZ(value, ref outputValue, ref fieldValue);
+                        error = field.GetCompiledValue(value, ref outputValue, ref fieldValue);
 
                     }
                     // The value is stored under the field's d6vDpZ name, so that name must be the
@@ -561,7 +561,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        error = field.BAdatZ(value, ref outputValue, ref fieldValue);
+                        error = field.GetCompiledValue(value, ref outputValue, ref fieldValue);
 
                     }
                     item.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), fieldValue);
@@ -611,7 +611,7 @@ namespace ListUpdaterEngine
                     }
                     else
                     {
-                        error = field.BAdatZ(value, ref outputValue, ref fieldValue);
+                        error = field.GetCompiledValue(value, ref outputValue, ref fieldValue);
 
                     }
 
@@ -800,7 +800,7 @@ namespace ListUpdaterEngine
                                 var domains = this.dx.PermissionsMapping.DomainsList;
                                 string mappedAccount = string.Empty;
                                 var accountHelper = new __nd696e69bc17857f94b8e2375.__n6f74d8d40b0ba6bf9f6740ca();
-                                string domainName = accountHelper.quDruZ(value);
+                                string domainName = accountHelper.GetDomainName(value);
                                 string accountName = accountHelper.umsqI(value);
                                 foreach (Pelvera.DocKIT.Controls.MappingDomains domain in domains)
                                 {

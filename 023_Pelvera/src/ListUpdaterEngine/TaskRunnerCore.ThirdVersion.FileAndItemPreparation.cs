@@ -48,7 +48,7 @@ namespace ListUpdaterEngine
                 }
                 // Both branches pass the same arguments with a final false. Keep the two calls
                 // identical so that each mode sees the same state.
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 lg(file);
             }
             else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
@@ -58,7 +58,7 @@ namespace ListUpdaterEngine
                     eb = true;
                     fe = rows[0];
                 }
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
+                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
                 lg(file);
             }
 
@@ -120,12 +120,12 @@ namespace ListUpdaterEngine
                 jq(file);
             }
 
-            // itg8QZ holds the approval-status error text. It is cleared first so that only errors
+            // approvalStatusError holds the approval-status error text. It is cleared first so that only errors
             // from this pass are reported later.
-            itg8QZ = "";
+            approvalStatusError = "";
             if (ZLQ3L == u.º())
             {
-                itg8QZ = jw(true);
+                approvalStatusError = jw(true);
             }
             else if (dv != null)
             {
@@ -133,17 +133,17 @@ namespace ListUpdaterEngine
                 fl.Metadata.FileContentApprovalStatusColumnName = dv.MetadataSettings.FileContentApprovalStatusColumnName;
                 fl.Metadata.FileApproverCommentsOption = dv.MetadataSettings.FileApproverCommentsOption;
                 fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
-                itg8QZ = jw(true);
+                approvalStatusError = jw(true);
             }
 
             // The status is resolved from settings only when jw found no error. Otherwise ff and
             // fg keep their earlier values.
-            if (itg8QZ == "")
+            if (approvalStatusError == "")
             {
                 switch (fl.Metadata.FileContentApprovalStatus)
                 {
                     case ContentApprovalStatusOptions.Default:
-                        itg8QZ = "";
+                        approvalStatusError = "";
                         ff = SPContentApprovalStatusType.Pending;
                         fg = "";
                         break;
@@ -155,17 +155,17 @@ namespace ListUpdaterEngine
                             // column name can therefore end up in the message.
                             if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
                             {
-                                itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                                approvalStatusError = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
                             else
                             {
-                                itg8QZ = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                                approvalStatusError = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
                             }
                             fg = "";
                         }
                         break;
                     default:
-                        itg8QZ = "";
+                        approvalStatusError = "";
                         // Any value other than Default or MapFromColumn is cast straight to
                         // SPContentApprovalStatusType. The two enums must therefore keep matching
                         // numeric values.
@@ -216,7 +216,7 @@ namespace ListUpdaterEngine
                 foreach (MappingColumns column in dv.ColumnMapping.Columns)
                 {
                     // The type match ignores case. Finding one column of this type is enough to
-                    // run B0GnYZ over the whole mapping.
+                    // run BuildMappedValues over the whole mapping.
                     if (string.Equals(column.type, u.acr(), StringComparison.InvariantCultureIgnoreCase))
                     {
                         hasMappedColumns = true;
@@ -227,14 +227,14 @@ namespace ListUpdaterEngine
 
             if (hasMappedColumns)
             {
-                // sourceRow stays null when no row matched, so B0GnYZ must accept a null row. The
+                // sourceRow stays null when no row matched, so BuildMappedValues must accept a null row. The
                 // result is appended, unlike the PZzPXZ result above.
                 DataRow sourceRow = null;
                 if (eb && fe != null)
                 {
                     sourceRow = rows[0];
                 }
-                LzuhVZ += B0GnYZ(file, sourceRow, out ea);
+                LzuhVZ += BuildMappedValues(file, sourceRow, out ea);
                 ubryP = ubryP || LzuhVZ != string.Empty;
             }
 
@@ -287,8 +287,8 @@ namespace ListUpdaterEngine
                     fe = rows[0];
                     R18Bs(fe);
                 }
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
-                pjszUZ(item);
+                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
+                FillRuleRow(item);
             }
             else if (ZLQ3L == u.º() || ZLQ3L == u.tz())
             {
@@ -297,8 +297,8 @@ namespace ListUpdaterEngine
                     eb = true;
                     fe = rows[0];
                 }
-                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, qnBPAZ, AXP7rZ, false);
-                pjszUZ(item);
+                lf(YU5yFZ, ei, eh, ew, ex, eu, y0wycZ, BP2AZ, PjDBl, listTemplateId, listBaseType, false);
+                FillRuleRow(item);
             }
 
             if (gc == ItemActionOptions.Delete)
@@ -356,10 +356,10 @@ namespace ListUpdaterEngine
                 jq(item);
             }
 
-            itg8QZ = "";
+            approvalStatusError = "";
             if (ZLQ3L == u.º())
             {
-                itg8QZ = jw(true);
+                approvalStatusError = jw(true);
             }
             else if (dv != null)
             {
@@ -369,18 +369,18 @@ namespace ListUpdaterEngine
                 fl.Metadata.FileContentApprovalStatusComment = dv.MetadataSettings.FileContentApprovalStatusComment;
                 // Here jw runs after dv's approval settings are copied into fl, as in the file
                 // overload.
-                itg8QZ = jw(true);
+                approvalStatusError = jw(true);
             }
 
             // The chain reads the item's site version family. On SharePoint Online with a dv, the
             // status is resolved again even when jw already reported an error.
             bool isOnline = item.KsvQaZ().__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SharePointOnline;
-            if (itg8QZ == "" || (isOnline && dv != null))
+            if (approvalStatusError == "" || (isOnline && dv != null))
             {
                 switch (fl.Metadata.FileContentApprovalStatus)
                 {
                     case ContentApprovalStatusOptions.Default:
-                        itg8QZ = "";
+                        approvalStatusError = "";
                         ff = SPContentApprovalStatusType.Pending;
                         fg = "";
                         break;
@@ -389,17 +389,17 @@ namespace ListUpdaterEngine
                         {
                             if (rows[0].Table.Columns.Contains(fl.Metadata.FileContentApprovalStatusColumnName))
                             {
-                                itg8QZ = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                                approvalStatusError = js(rows[0][fl.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             }
                             else
                             {
-                                itg8QZ = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
+                                approvalStatusError = string.Concat(u.aaq(), fl.Metadata.FileContentApprovalStatusColumnName, u.aar());
                             }
                             fg = "";
                         }
                         break;
                     default:
-                        itg8QZ = "";
+                        approvalStatusError = "";
                         ff = (SPContentApprovalStatusType)fl.Metadata.FileContentApprovalStatus;
                         fg = "";
                         break;
@@ -449,8 +449,8 @@ namespace ListUpdaterEngine
 
             if (hasMappedColumns)
             {
-                // fe may be null when no row matched. B0GnYZ receives it as it is.
-                mappedResult = B0GnYZ(item, fe, out ea, false);
+                // fe may be null when no row matched. BuildMappedValues receives it as it is.
+                mappedResult = BuildMappedValues(item, fe, out ea, false);
                 LzuhVZ = kp(LzuhVZ, mappedResult);
                 ubryP = ubryP || LzuhVZ != string.Empty;
             }
@@ -732,9 +732,9 @@ namespace ListUpdaterEngine
                     }
                     xmw2z = string.Concat(xmw2z, u.aea(), fd);
                 }
-                if (itg8QZ != "")
+                if (approvalStatusError != "")
                 {
-                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), itg8QZ));
+                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), approvalStatusError));
                 }
                 // Progress is added only on this path and in HandleExistingFile. The empty-table
                 // return below does not add it.
@@ -915,9 +915,9 @@ namespace ListUpdaterEngine
                     }
                     xmw2z = string.Concat(xmw2z, u.aea(), fd);
                 }
-                if (itg8QZ != "")
+                if (approvalStatusError != "")
                 {
-                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), itg8QZ));
+                    xmw2z = kp(xmw2z, string.Concat(u.aeb(), approvalStatusError));
                 }
                 awv += progress;
                 ZmeCY();

@@ -112,7 +112,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                         // The combined expression is wrapped in the opening and closing text from
                         // ә and Ө before it is stored in clImz.
-                        clImz = b.ar.ә() + currentGroup.C0xxtZ() + b.ar.Ө();
+                        clImz = b.ar.ә() + currentGroup.ToCaml() + b.ar.Ө();
                     }
                     else
                     {
@@ -126,7 +126,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             currentGroup = b.q.xTt9XZ(new b.o[] {he[0], currentRule});
                         }
-                        clImz = b.ar.ә() + currentGroup.C0xxtZ() + b.ar.Ө();
+                        clImz = b.ar.ә() + currentGroup.ToCaml() + b.ar.Ө();
                         // Both are reset after the final join so that no state reaches a later
                         // call.
                         currentGroup = null;
@@ -303,7 +303,7 @@ namespace Pelvera.SPListX.Exporting
             DateTime boundaryDate;
             try
             {
-                boundaryDate = dateTime.AddMinutes(-drDtpZ.b3xyB()).Date;
+                boundaryDate = dateTime.AddMinutes(-currentList.b3xyB()).Date;
             }
             catch (Exception ex)
             {
@@ -1003,7 +1003,7 @@ namespace Pelvera.SPListX.Exporting
                         foreach (
                             __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339
                                 field in (CollectionBase)
-                                      drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                                      currentList.__nec6e1c77fb34b500939e1aa0())
                         {
                             // A column is skipped when the field's internal name equals Ѓ, or when
                             // a column with that name already exists. The existence check prevents

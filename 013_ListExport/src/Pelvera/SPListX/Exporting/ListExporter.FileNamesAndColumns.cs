@@ -310,7 +310,7 @@ namespace Pelvera.SPListX.Exporting
 
 						// The item's own dates are used only in this mode. Otherwise the current
 						// time stays in place until the dates passed in are used at the end.
-						if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+						if (currentList.__n44743630dc4ac83e8f128480() == 1)
 						{
 							createdDate = streamExport.__n0fc594b1c5bd7c30c6eac959();
 							modifiedDate = streamExport.__nd0fc033fe0615cbd05cb88c8();
@@ -379,7 +379,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						fileMode = FileMode.CreateNew;
 						bWxRE = 1;
-						if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+						if (currentList.__n44743630dc4ac83e8f128480() == 1)
 						{
 							dt = be.akm();
 						}
@@ -555,7 +555,7 @@ namespace Pelvera.SPListX.Exporting
 						{
 							if (string.IsNullOrEmpty(xmw2z))
 							{
-								if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+								if (currentList.__n44743630dc4ac83e8f128480() == 1)
 								{
 									dt = be.akl();
 								}
@@ -618,7 +618,7 @@ namespace Pelvera.SPListX.Exporting
 				// file. With packaging turned on, the file dates are left alone.
 				if (writeSuccessful == true && hc.CompressionSettings.EnablePackaging == false)
 				{
-					if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+					if (currentList.__n44743630dc4ac83e8f128480() == 1)
 					{
 						if (hc.FileOptions.RetainCreatedDate)
 						{
@@ -671,7 +671,7 @@ namespace Pelvera.SPListX.Exporting
 						}
 						else
 						{
-							if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+							if (currentList.__n44743630dc4ac83e8f128480() == 1)
 							{
 								er++;
 							}
@@ -688,7 +688,7 @@ namespace Pelvera.SPListX.Exporting
 					{
 						el += ge;
 						eo += ge;
-						W6a8KZ++;
+						overwrittenCount++;
 					}
 				}
 			}
@@ -759,7 +759,7 @@ namespace Pelvera.SPListX.Exporting
 					}
 
 					// Create the metadata columns.
-					A8vZiZ.B9bLt(br3p0Z.bns.GetEnumerator());
+					A8vZiZ.B9bLt(ColumnSet.bns.GetEnumerator());
 				}
 				catch (ApplicationException appEx)
 				{
@@ -911,7 +911,7 @@ namespace Pelvera.SPListX.Exporting
 				// An unknown culture name throws before the loop, so no column is filled and only
 				// the outer log records the failure.
 				listCulture = new CultureInfo(item.__n1d5807abc8184973b577bed1(), false);
-				foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 enmDCol in br3p0Z.bns)
+				foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 enmDCol in ColumnSet.bns)
 				{
 					dataColumn = default(aa);
 					dispName = enmDCol.d6vDpZ();
@@ -1126,7 +1126,7 @@ namespace Pelvera.SPListX.Exporting
 					string returnValue = hb.MFcEb().rcq6mZ(ppyWz.__n1953fde343b39b9acb0f4be5(),
 														hb,
 														columnData.tc.ToString(),
-														drDtpZ,
+														currentList,
 														ref error);
 					// If the conversion reports an error, the raw value is written instead.
 					if (string.IsNullOrEmpty(error))

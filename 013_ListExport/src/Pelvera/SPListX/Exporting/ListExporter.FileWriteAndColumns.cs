@@ -39,7 +39,7 @@ namespace Pelvera.SPListX.Exporting
                         eh = gr.ToString();
                         // Only type 1 reads the created and modified dates from the file item. For
                         // other types the caller's createdDate and modifiedDate are used later.
-                        if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                        if (currentList.__n44743630dc4ac83e8f128480() == 1)
                         {
                             sourceCreatedDate = fileItem.__n0fc594b1c5bd7c30c6eac959();
                             sourceModifiedDate = fileItem.__nd0fc033fe0615cbd05cb88c8();
@@ -98,7 +98,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         fileMode = System.IO.FileMode.CreateNew;
                         bWxRE = 1;
-                        if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                        if (currentList.__n44743630dc4ac83e8f128480() == 1)
                         {
                             ec = b.ar.acz();
                         }
@@ -260,7 +260,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             if (string.IsNullOrEmpty(xmw2z) == true)
                             {
-                                if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                                if (currentList.__n44743630dc4ac83e8f128480() == 1)
                                 {
                                     ec = b.ar.ads();
                                 }
@@ -320,7 +320,7 @@ namespace Pelvera.SPListX.Exporting
                 // the source item. Any other type uses the dates passed in by the caller.
                 if (isSaved == true)
                 {
-                    if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                    if (currentList.__n44743630dc4ac83e8f128480() == 1)
                     {
                         if (fz.FileOptions.RetainCreatedDate)
                         {
@@ -372,7 +372,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 NNjy9++;
                             }
-                            else if (drDtpZ.__n44743630dc4ac83e8f128480() == 1)
+                            else if (currentList.__n44743630dc4ac83e8f128480() == 1)
                             {
                                 fa++;
                             }
@@ -387,7 +387,7 @@ namespace Pelvera.SPListX.Exporting
                         case 3:
                             eu += gr;
                             ex += gr;
-                            W6a8KZ++;
+                            overwrittenCount++;
                             break;
                     }
                 }
@@ -453,9 +453,9 @@ namespace Pelvera.SPListX.Exporting
                         }
                     }
 
-                    // Field columns are added in the order of br3p0Z.azk. WriteMetadataRow writes
+                    // Field columns are added in the order of ColumnSet.azk. WriteMetadataRow writes
                     // cell values in that same order, so both must walk the same collection.
-                    A8vZiZ.B9bLt(br3p0Z.azk.GetEnumerator());
+                    A8vZiZ.B9bLt(ColumnSet.azk.GetEnumerator());
                 }
                 catch (System.ApplicationException ex)
                 {
@@ -599,11 +599,11 @@ namespace Pelvera.SPListX.Exporting
                 // The list's locale is used, so day and month order in date strings is read the
                 // way the site formats them.
                 culture = new System.Globalization.CultureInfo(listInfo.__n1d5807abc8184973b577bed1(), false);
-                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.azk)
+                foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.azk)
                 {
                     field = new ac();
                     fieldKey = column.d6vDpZ();
-                    // Every column key in br3p0Z.azk must already have an entry in gb. The entry
+                    // Every column key in ColumnSet.azk must already have an entry in gb. The entry
                     // is updated and stored back at the same key.
                     field = (ac)gb[fieldKey];
                     rawValue = null;
@@ -801,12 +801,12 @@ namespace Pelvera.SPListX.Exporting
                             // kr runs once per request.
                             if (A8vZiZ.ZPW2Q)
                             {
-                                kr(drDtpZ.__na125081a0ea7a5c88b26f709(), A8vZiZ.azn);
+                                kr(currentList.__na125081a0ea7a5c88b26f709(), A8vZiZ.azn);
                                 A8vZiZ.ZPW2Q = false;
                             }
                             PopulateFieldValues(listInfo, useItemValues, itemValues, propertyValues);
                             ac field;
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in br3p0Z.azk)
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 column in ColumnSet.azk)
                             {
                                 try
                                 {

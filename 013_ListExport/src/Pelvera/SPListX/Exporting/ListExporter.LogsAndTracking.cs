@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
             lz = 0;
             ma = 0;
             mc = 0;
-            W6a8KZ = 0;
+            overwrittenCount = 0;
             HFGYp = 0;
             lf = "";
             OOkLy = 1;
@@ -261,7 +261,7 @@ namespace Pelvera.SPListX.Exporting
             kx = "";
             lf = "";
             OOkLy = 1;
-            lYCbiZ = "";
+            writtenFileName = "";
             li = new List<ListViewInformation>();
             M4gJ8 = new List<string>();
             // la is the start time written at the front of each log line for this list.
@@ -411,9 +411,9 @@ namespace Pelvera.SPListX.Exporting
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 format = null;
                         if (hw.Metadata.ExportMetadataColumns == ExportMetadataColumnsOptions.ExportSelected)
                         {
-                            foreach (string columnName in br3p0Z.bqz.Keys)
+                            foreach (string columnName in ColumnSet.bqz.Keys)
                             {
-                                format = br3p0Z.bqz[columnName];
+                                format = ColumnSet.bqz[columnName];
                                 // A selected column with no format is still recorded, under its
                                 // own name with a fixed type text and a false flag.
                                 if (format == null)
@@ -427,7 +427,7 @@ namespace Pelvera.SPListX.Exporting
                         {
                             // Every known metadata format is recorded with a true flag when all
                             // columns are exported.
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataFormat in br3p0Z.bqy)
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 metadataFormat in ColumnSet.bqy)
                             {
                                 uGStPZ.Rows.Add(listViewFormatted.__na125081a0ea7a5c88b26f709(), metadataFormat.BYp5WZ(), metadataFormat.__nb0abfb095c5eae6afe17cf63(), true);
                             }
@@ -448,8 +448,8 @@ namespace Pelvera.SPListX.Exporting
                         {
                             bool found = false;
                             // The scan continues after a match, and found stays true once set.
-                            // Only condition fields with no matching column in drDtpZ go to kk.
-                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 data in drDtpZ.__nec6e1c77fb34b500939e1aa0())
+                            // Only condition fields with no matching column in currentList go to kk.
+                            foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 data in currentList.__nec6e1c77fb34b500939e1aa0())
                             {
                                 if (string.Equals(data.ytPx1Z(), collection.DisplayName, StringComparison.InvariantCultureIgnoreCase))
                                 {
@@ -598,10 +598,10 @@ namespace Pelvera.SPListX.Exporting
             string tempSite = string.Empty;
             try
             {
-                // The site key comes from drDtpZ when it exists, otherwise from KSsPu when ZLQ3L
+                // The site key comes from currentList when it exists, otherwise from KSsPu when ZLQ3L
                 // matches bg.aex(), otherwise empty.
-                if (drDtpZ != null)
-                    tempSite = drDtpZ.__na125081a0ea7a5c88b26f709();
+                if (currentList != null)
+                    tempSite = currentList.__na125081a0ea7a5c88b26f709();
                 else if (ZLQ3L == bg.aex())
                     tempSite = KSsPu;
                 else
@@ -612,15 +612,15 @@ namespace Pelvera.SPListX.Exporting
                 {
                     // The values are positional against the S7Jev columns, so their order must
                     // follow CreateTrackDataSet.
-                    ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, lYCbiZ, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky);
+                    ZKG82Z = S7Jev.Rows.Add(kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky);
                     TBRI1Z = tempSite;
                     kl = ku;
                 }
                 else
                 {
-                    ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, lYCbiZ, li, SYKVk,
-                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, W6a8KZ, mc, HFGYp, kx, xmw2z, mh, ky};
+                    ZKG82Z.ItemArray = new object[] { kq, E1WXf.ToLower(), ku, tempSite, writtenFileName, li, SYKVk,
+                        lp, VQ4KzZ, lu, lv, lw, lx, ly, NNjy9, lz, ma, overwrittenCount, mc, HFGYp, kx, xmw2z, mh, ky};
                 }
                 S7Jev.AcceptChanges();
                 ke.AcceptChanges();

@@ -109,7 +109,7 @@ namespace Pelvera.SPListX.Exporting
                                     booleanExpression = b.i.co(booleanExpression, this.jr[k]);
                                 }
                             }
-                            this.clImz = bg.aoq() + booleanExpression.C0xxtZ() + bg.aor();
+                            this.clImz = bg.aoq() + booleanExpression.ToCaml() + bg.aor();
                         }
                         else
                         {
@@ -123,7 +123,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 booleanExpression = b.r.xTt9XZ(new b.i[] { jr[0], parserTree });
                             }
-                            this.clImz = bg.aoq() + booleanExpression.C0xxtZ() + bg.aor();
+                            this.clImz = bg.aoq() + booleanExpression.ToCaml() + bg.aor();
                             booleanExpression = null;
                             parserTree = null;
                         }
@@ -251,7 +251,7 @@ namespace Pelvera.SPListX.Exporting
                 // Shifts the date by the offset returned from b3xyB, counted in minutes, and drops
                 // the time of day. For example, an offset of 300 turns 10 Jan 02:00 into 9 Jan. An
                 // overflow past the DateTime range returns MinValue.
-                localDate = date.AddMinutes(0 - drDtpZ.b3xyB()).Date;
+                localDate = date.AddMinutes(0 - currentList.b3xyB()).Date;
             }
             catch (System.Exception ex)
             {

@@ -135,11 +135,11 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             }
                             xmw2z = xmw2z + s8MOg.p.adl() + gh;
                         }
-                        // An approval-status error from jr (itg8QZ) is merged into the item
+                        // An approval-status error from jr (approvalStatusError) is merged into the item
                         // message here.
-                        if (itg8QZ != "")
+                        if (approvalStatusError != "")
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afn() + itg8QZ);
+                            xmw2z = hq(xmw2z, s8MOg.p.afn() + approvalStatusError);
                         }
                         // A successful item that still carries a message gets the afo suffix on
                         // its status text, marking success with warnings.
@@ -270,9 +270,9 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             }
                             xmw2z = xmw2z + s8MOg.p.adl() + gh;
                         }
-                        if (itg8QZ != "")
+                        if (approvalStatusError != "")
                         {
-                            xmw2z = hq(xmw2z, s8MOg.p.afn() + itg8QZ);
+                            xmw2z = hq(xmw2z, s8MOg.p.afn() + approvalStatusError);
                         }
                         if (bWxRE > 0 && xmw2z.Trim() != string.Empty)
                         {
@@ -347,18 +347,18 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
             ld(listItem);
             le(listItem);
 
-            itg8QZ = "";
+            approvalStatusError = "";
             // A non-empty result from lo takes precedence, and the configured approval option is
             // then skipped entirely.
-            itg8QZ = lo(true);
+            approvalStatusError = lo(true);
 
-            if (itg8QZ == "")
+            if (approvalStatusError == "")
             {
                 switch (dr.Metadata.FileContentApprovalStatus)
                 {
                     case Pelvera.XPlica.Exporting.Model.ContentApprovalStatusOptions.None:
                         {
-                            itg8QZ = "";
+                            approvalStatusError = "";
                             // With no approval option the status defaults to Pending with no
                             // comment.
                             gj = Pelvera.XPlica.Exporting.XPlicaListManagement12.SPContentApprovalStatusType.Pending;
@@ -367,23 +367,23 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         }
                     case Pelvera.XPlica.Exporting.Model.ContentApprovalStatusOptions.SharePointColumn:
                         {
-                            itg8QZ = li(fs, false);
+                            approvalStatusError = li(fs, false);
                             gk = t8jNQZ;
                             break;
                         }
                     case Pelvera.XPlica.Exporting.Model.ContentApprovalStatusOptions.MetadataFileColumn:
                         {
-                            // With no lookup row this option leaves itg8QZ, gj and gk at their
+                            // With no lookup row this option leaves approvalStatusError, gj and gk at their
                             // earlier values.
                             if (rows == null || rows.Length == 0)
                                 break;
-                            itg8QZ = li(rows[0][dr.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
+                            approvalStatusError = li(rows[0][dr.Metadata.FileContentApprovalStatusColumnName].ToString(), false);
                             gk = rows[0][dr.Metadata.FileContentApprovalStatusComment].ToString();
                             break;
                         }
                     default:
                         {
-                            itg8QZ = "";
+                            approvalStatusError = "";
                             // Any other option value is cast directly to
                             // SPContentApprovalStatusType, so the two enums must keep matching
                             // numeric values.
@@ -877,7 +877,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                         {
                             // Errors are caught and returned as the message, so callers see them
                             // in the summary instead of as exceptions.
-                            message = field.BAdatZ(value, ref assignedValue, ref storedValue);
+                            message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                         }
                         file.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), storedValue);
                     }
@@ -930,7 +930,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     else
                     {
-                        message = field.BAdatZ(value, ref assignedValue, ref storedValue);
+                        message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                     }
 
                     // The stored form is written only when dv reports 1; otherwise the assigned
@@ -1038,7 +1038,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     }
                     else
                     {
-                        message = field.BAdatZ(value, ref assignedValue, ref storedValue);
+                        message = field.GetCompiledValue(value, ref assignedValue, ref storedValue);
                     }
                     if (setValue)
                         listItem.__n0dbb4f2970696647f5a04bd4(field.d6vDpZ(), assignedValue);
@@ -1137,7 +1137,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                     // The date format and user-ID query type are switched to the source culture
                     // only while reading the values; the finally block restores the lookup
                     // settings even when the method returns normally.
-                    culture = new System.Globalization.CultureInfo(drDtpZ.__n1d5807abc8184973b577bed1(), false);
+                    culture = new System.Globalization.CultureInfo(currentList.__n1d5807abc8184973b577bed1(), false);
                     dv.__n9d60999e0873437f81ae32ae(culture.DateTimeFormat.ShortDatePattern + s8MOg.p.acx() + culture.DateTimeFormat.LongTimePattern);
                     dv.__n4390fbaffb518faa00719c01(default(Pelvera.Office.SharePoint.Remoting.RequestManagement.UserIDQueryType));
 
