@@ -639,7 +639,7 @@ namespace ListExport
     public partial class ListExporter
     {
         /// <summary>The metadata file's writer (_exportedFile) under the name the closing step closes it by.</summary>
-        private ExportWriterBase A8vZiZ { get { return _exportedFile; } set { _exportedFile = value; } }
+        private ExportWriterBase MetadataFileWriter { get { return _exportedFile; } set { _exportedFile = value; } }
         private ExportWriterBase ExcelAccessStreamer;
         private DataTable gw;
         private TaskSettings he { get { return _taskoptions; } set { _taskoptions = value; } }

@@ -1057,7 +1057,7 @@ namespace ListExport
             {
 
 
-                if (A8vZiZ != null)
+                if (MetadataFileWriter != null)
                 {
                     bool blnComplete = true;
                     try
@@ -1066,10 +1066,10 @@ namespace ListExport
                         ef = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
                         M4gJ8 = new List<string>();
 
-                        // The three view-tracking fields are reset before A8vZiZ is closed, so
+                        // The three view-tracking fields are reset before MetadataFileWriter is closed, so
                         // they are cleared even when Close throws.
-                        A8vZiZ.Close();
-                        A8vZiZ = null;
+                        MetadataFileWriter.Close();
+                        MetadataFileWriter = null;
                         this.gn = null;
                         if (this.hf != null)
                         {
@@ -1089,7 +1089,7 @@ namespace ListExport
                     finally
                     {
                         // The record, XML, summary and dataset files are written again only when
-                        // closing A8vZiZ threw, so the error text appended to hv and the raised
+                        // closing MetadataFileWriter threw, so the error text appended to hv and the raised
                         // MUwWw reach the saved files.
                         if (blnComplete == false)
                         {
@@ -1101,7 +1101,7 @@ namespace ListExport
                     }
                 }
                 // ExportFileList runs only when gw is set, and SaveExportFile only when gx is set;
-                // both run after A8vZiZ is closed and before drDtpZ is disposed.
+                // both run after MetadataFileWriter is closed and before drDtpZ is disposed.
                 if (gw != null)
                     ExportFileList(gu, gv);
 

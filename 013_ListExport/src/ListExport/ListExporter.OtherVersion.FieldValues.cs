@@ -27,7 +27,7 @@ namespace ListExport
             {
                 if (fieldType == ExportStrings.aok() || fieldType == ExportStrings.buz())
                 {
-                    A8vZiZ.ButXn(fieldValue, false);
+                    MetadataFileWriter.ButXn(fieldValue, false);
                 }
                 else if (fieldType == ExportStrings.acb() || fieldType == ExportStrings.bts())
                 {
@@ -38,61 +38,61 @@ namespace ListExport
                             string itemValue = string.Empty;
                             Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bha(), mapping.ytPx1Z());
                             itemValue = mapping.rQfWqZ((ExportRequests.ListItem2)((object)listItem as __n9571a7e38acef1757c493517.ExportJob));
-                            if (A8vZiZ.IsList)
+                            if (MetadataFileWriter.IsList)
                             {
                                 itemValue = System.Web.HttpUtility.HtmlDecode(itemValue);
                             }
                             if (format.customFormat.Equals(ExportStrings.bva()))
                             {
-                                A8vZiZ.ButXn(StripAngleBrackets(itemValue), false);
+                                MetadataFileWriter.ButXn(StripAngleBrackets(itemValue), false);
                             }
                             else if (format.customFormat.Equals(ExportStrings.bvb()))
                             {
-                                A8vZiZ.ButXn(itemValue, false);
+                                MetadataFileWriter.ButXn(itemValue, false);
                             }
                             else
                             {
-                                A8vZiZ.ButXn(itemValue, false);
+                                MetadataFileWriter.ButXn(itemValue, false);
                             }
                         }
                         catch (Exception ex)
                         {
                             Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bxm(), ex.Message);
-                            if (A8vZiZ.IsList)
+                            if (MetadataFileWriter.IsList)
                             {
                                 fieldValue = System.Web.HttpUtility.HtmlDecode(fieldValue);
                             }
                             if (format.customFormat.Equals(ExportStrings.bva()))
                             {
-                                A8vZiZ.ButXn(StripAngleBrackets(fieldValue), false);
+                                MetadataFileWriter.ButXn(StripAngleBrackets(fieldValue), false);
                             }
                             else if (format.customFormat.Equals(ExportStrings.bvb()))
                             {
-                                A8vZiZ.ButXn(fieldValue, false);
+                                MetadataFileWriter.ButXn(fieldValue, false);
                             }
                             else
                             {
-                                A8vZiZ.ButXn(fieldValue, false);
+                                MetadataFileWriter.ButXn(fieldValue, false);
                             }
                         }
                     }
                     else
                     {
-                        if (A8vZiZ.IsList)
+                        if (MetadataFileWriter.IsList)
                         {
                             fieldValue = System.Web.HttpUtility.HtmlDecode(fieldValue);
                         }
                         if (format.customFormat.Equals(ExportStrings.bva()))
                         {
-                            A8vZiZ.ButXn(StripAngleBrackets(fieldValue), false);
+                            MetadataFileWriter.ButXn(StripAngleBrackets(fieldValue), false);
                         }
                         else if (format.customFormat.Equals(ExportStrings.bvb()))
                         {
-                            A8vZiZ.ButXn(fieldValue, false);
+                            MetadataFileWriter.ButXn(fieldValue, false);
                         }
                         else
                         {
-                            A8vZiZ.ButXn(fieldValue, false);
+                            MetadataFileWriter.ButXn(fieldValue, false);
                         }
                     }
                 }
@@ -109,7 +109,7 @@ namespace ListExport
                         }
                         position++;
                     }
-                    A8vZiZ.ButXn(ReplaceFormatTokens(formatValue, format.customFormat, mapping, position.ToString()), false);
+                    MetadataFileWriter.ButXn(ReplaceFormatTokens(formatValue, format.customFormat, mapping, position.ToString()), false);
                 }
                 else if (fieldType == ExportStrings.ayk())
                 {
@@ -133,20 +133,20 @@ namespace ListExport
                             lookupText = string.Format(ExportStrings.bvc(), lookupText, ReplaceFormatTokens(lookupEntries[index], format.customFormat, mapping, position.ToString()));
                         }
                     }
-                    A8vZiZ.ButXn(lookupText.TrimStart(new char[] { ';' }), false);
+                    MetadataFileWriter.ButXn(lookupText.TrimStart(new char[] { ';' }), false);
                 }
                 else if (fieldType == ExportStrings.aig())
                 {
-                    A8vZiZ.ButXn(fieldValue, false);
+                    MetadataFileWriter.ButXn(fieldValue, false);
                 }
                 else if (fieldType == ExportStrings.aic() || fieldType == ExportStrings.µ())
                 {
                     formatValue = format.customFormat;
-                    A8vZiZ.ButXn(FormatDateValue(formatValue, fieldValue), false);
+                    MetadataFileWriter.ButXn(FormatDateValue(formatValue, fieldValue), false);
                 }
                 else if (fieldType == ExportStrings.abz())
                 {
-                    A8vZiZ.ButXn(ReplaceFormatTokens(fieldValue, format.customFormat, mapping, string.Empty), false);
+                    MetadataFileWriter.ButXn(ReplaceFormatTokens(fieldValue, format.customFormat, mapping, string.Empty), false);
                 }
                 else if (fieldType == ExportStrings.aym())
                 {
@@ -157,17 +157,17 @@ namespace ListExport
                     {
                         lookupvals = string.Format(ExportStrings.bvc(), lookupvals, ReplaceFormatTokens(lookupvalues[index], format.customFormat, mapping, string.Empty));
                     }
-                    A8vZiZ.ButXn(lookupvals.TrimStart(new char[]{';'}), false);
+                    MetadataFileWriter.ButXn(lookupvals.TrimStart(new char[]{';'}), false);
                 }
                 else if (fieldType == ExportStrings.aby() || fieldType == ExportStrings.aid())
                 {
                     formatValue = format.customFormat;
-                    A8vZiZ.ButXn(MapRoleValue(fieldValue, formatValue), false);
+                    MetadataFileWriter.ButXn(MapRoleValue(fieldValue, formatValue), false);
                 }
                 else if (fieldType == ExportStrings.aie() || fieldType == ExportStrings.abx())
                 {
                     formatValue = format.customFormat;
-                    A8vZiZ.ButXn(ResolveDirectoryTokens(formatValue, fieldValue), false);
+                    MetadataFileWriter.ButXn(ResolveDirectoryTokens(formatValue, fieldValue), false);
                 }
                 else if (fieldType == ExportStrings.brr())
                 {
@@ -181,11 +181,11 @@ namespace ListExport
                             hYPeLINK = string.Format(ExportStrings.bvc(), hYPeLINK, ResolveDirectoryTokens(formatValue, hypelink[i]));
                         }
                     }
-                    A8vZiZ.ButXn(hYPeLINK.TrimStart(new char[]{';'}), false);
+                    MetadataFileWriter.ButXn(hYPeLINK.TrimStart(new char[]{';'}), false);
                 }
                 else if (fieldType == ExportStrings.buy() || fieldType == ExportStrings.μ())
                 {
-                    A8vZiZ.ButXn(fieldValue, false);
+                    MetadataFileWriter.ButXn(fieldValue, false);
                 }
                 else if (fieldType == ExportStrings.abw() || fieldType == ExportStrings.btt())
                 {
@@ -200,7 +200,7 @@ namespace ListExport
                         }
                         position++;
                     }
-                    A8vZiZ.ButXn(ReplaceFormatTokens(formatValue, format.customFormat, mapping, position.ToString()), false);
+                    MetadataFileWriter.ButXn(ReplaceFormatTokens(formatValue, format.customFormat, mapping, position.ToString()), false);
                 }
                 else if (fieldType == ExportStrings.brs() || fieldType == ExportStrings.btu())
                 {
@@ -209,7 +209,7 @@ namespace ListExport
                     {
                         if (string.IsNullOrEmpty(fieldValue))
                         {
-                            A8vZiZ.ButXn(fieldValue, false);
+                            MetadataFileWriter.ButXn(fieldValue, false);
                         }
                         else
                         {
@@ -218,29 +218,29 @@ namespace ListExport
                             {
                                 RichText = string.Format(ExportStrings.bvc(), RichText, ResolveLookupTokens(format.customFormat, mcentry[index], mapping));
                             }
-                            A8vZiZ.ButXn(RichText.TrimStart(new char[] { ';' }), false);
+                            MetadataFileWriter.ButXn(RichText.TrimStart(new char[] { ';' }), false);
                         }
                     }
                     else
                     {
-                        A8vZiZ.ButXn(ResolveLookupTokens(format.customFormat, fieldValue, mapping), false);
+                        MetadataFileWriter.ButXn(ResolveLookupTokens(format.customFormat, fieldValue, mapping), false);
                     }
                 }
                 else if (fieldType == ExportStrings.bru())
                 {
-                    A8vZiZ.ButXn(fieldValue, false);
+                    MetadataFileWriter.ButXn(fieldValue, false);
                 }
                 else if (fieldType == ExportStrings.abu())
                 {
-                    A8vZiZ.ButXn(ResolveLookupValue(fieldValue, format.customFormat), false);
+                    MetadataFileWriter.ButXn(ResolveLookupValue(fieldValue, format.customFormat), false);
                 }
                 else if (fieldType == ExportStrings.bgs())
                 {
-                    A8vZiZ.ButXn(ResolveTermValue(fieldValue, format.customFormat), false);
+                    MetadataFileWriter.ButXn(ResolveTermValue(fieldValue, format.customFormat), false);
                 }
                 else
                 {
-                    A8vZiZ.ButXn(fieldValue, false);
+                    MetadataFileWriter.ButXn(fieldValue, false);
                 }
             }
             catch (Exception ex)
@@ -249,7 +249,7 @@ namespace ListExport
                 {
                     z9OHQ.AppendFormat(ExportStrings.bvd(), ExportRootPath, Environment.NewLine);
                 }
-                A8vZiZ.ButXn(fieldValue, false);
+                MetadataFileWriter.ButXn(fieldValue, false);
                 Logging.ExportLogger.GetLogger().WriteToLog(ExportStrings.btj(), ExportStrings.bve(), ex.Message);
             }
          }

@@ -189,7 +189,7 @@ namespace ListExport
                         {
                             // check if metadata file has been initialised
                             // otherwise initialise the support metadata file information
-                            if (xe.A8vZiZ == null)
+                            if (xe.MetadataFileWriter == null)
                             {
                                 // check if the target path exists
                                 if (!DirectoryHelper.vq(xe.ExportSettings.Metadata.MetadataFileExportPath))
@@ -202,7 +202,7 @@ namespace ListExport
                             }
 
                             // check if the support metadata file has been initialised
-                            if (xe.A8vZiZ != null)
+                            if (xe.MetadataFileWriter != null)
                             {
                                 // targetPath is still empty when the physical file is not
                                 // exported, so the metadata row then records no target location.
@@ -558,11 +558,11 @@ namespace ListExport
                     try
                     {
                         // The writer class follows the chosen file format. An unrecognised format
-                        // leaves A8vZiZ unset before Open is called.
+                        // leaves MetadataFileWriter unset before Open is called.
                         switch (xe.ExportSettings.Metadata.MetadataFileFormat)
                         {
                             case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.CSV:
-                                xe.A8vZiZ = new CsvMetadataWriter(xe);
+                                xe.MetadataFileWriter = new CsvMetadataWriter(xe);
                                 break;
                             case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XLSX:
                                 // The plain XLSX writer is used only for one specific ZLQ3L value
@@ -570,18 +570,18 @@ namespace ListExport
                                 // XLSX writer is used.
                                 if (xe.ZLQ3L == ExportStrings.й() && !xe.ExportSettings.SearchRuleSettings.EnableSearchBuffering)
                                 {
-                                    xe.A8vZiZ = new XlsxMetadataWriter(xe);
+                                    xe.MetadataFileWriter = new XlsxMetadataWriter(xe);
                                 }
                                 else
                                 {
-                                    xe.A8vZiZ = new BufferedXlsxMetadataWriter(xe);
+                                    xe.MetadataFileWriter = new BufferedXlsxMetadataWriter(xe);
                                 }
                                 break;
                             case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XML:
-                                xe.A8vZiZ = new XmlMetadataWriter(xe);
+                                xe.MetadataFileWriter = new XmlMetadataWriter(xe);
                                 break;
                             case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XMLDTD:
-                                xe.A8vZiZ = new XmlDtdMetadataWriter(xe);
+                                xe.MetadataFileWriter = new XmlDtdMetadataWriter(xe);
                                 break;
                         }
 
@@ -595,46 +595,46 @@ namespace ListExport
                         // applies. It opens with FileMode.Open and passes QjnIy instead of ZLQ3L.
                         if (File.Exists(filePath) && xe.ExportSettings.Metadata.AppendMetadataFile)
                         {
-                            xe.A8vZiZ.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Open, true, xe.QjnIy, false);
+                            xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Open, true, xe.QjnIy, false);
                         }
                         else if (File.Exists(filePath))
                         {
                             if (xe.ExportSettings.Metadata.AppendMetadataFile)
                             {
-                                xe.A8vZiZ.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Append, true, xe.ZLQ3L, false);
+                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.Append, true, xe.ZLQ3L, false);
                             }
                             else if (xe.ExportSettings.Metadata.OverwriteMetadataFile)
                             {
-                                xe.A8vZiZ.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.ZLQ3L, false);
+                                xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.ZLQ3L, false);
                             }
                         }
                         else
                         {
-                            xe.A8vZiZ.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.ZLQ3L, false);
+                            xe.MetadataFileWriter.Open(xe.ExportSettings.Metadata.MetadataFileExportPath, recipientTaskFilterQuery, "", FileMode.CreateNew, true, xe.ZLQ3L, false);
                         }
 
                         // verify if Metadata file has been successfully initialised and insert the required columns
                         // in to the Metadata file header
-                        if (xe.A8vZiZ != null)
+                        if (xe.MetadataFileWriter != null)
                         {
                             // list of columns to be inserted
                             List<string> columnNames = new List<string>() { ExportStrings.м(), ExportStrings.н(), ExportStrings.о() };
 
                             // create an new metadata column for the 'source path'
-                            xe.ESVwgZ = xe.A8vZiZ.SA5KrZ(ExportStrings.м(), ExportStrings.п(), true);
+                            xe.ESVwgZ = xe.MetadataFileWriter.SA5KrZ(ExportStrings.м(), ExportStrings.п(), true);
 
                             // check if the exporting actions has configured to download physical file
                             if (xe.ExportSettings.FileOptions.ExportPhysicalFile)
                             {
                                 // create a new metadata column for the 'target path'
                                 columnNames.Insert(1, ExportStrings.р());
-                                xe.KnaehZ = xe.A8vZiZ.SA5KrZ(ExportStrings.р(), ExportStrings.п(), true);
+                                xe.KnaehZ = xe.MetadataFileWriter.SA5KrZ(ExportStrings.р(), ExportStrings.п(), true);
                             }
 
                             // The header column order set here must match the order in which
                             // WriteMetadataEntry writes its values.
-                            xe.A8vZiZ.FBTW2Z = columnNames;
-                            xe.A8vZiZ.B9bLt(null);
+                            xe.MetadataFileWriter.FBTW2Z = columnNames;
+                            xe.MetadataFileWriter.B9bLt(null);
                         }
                     }
                     catch (Exception ex)
@@ -657,14 +657,14 @@ namespace ListExport
                 {
                     // Values are written in header order: source, target, one empty value, created
                     // date, modified date. Then the row is committed.
-                    xe.A8vZiZ.hEjtvZ(xe.ESVwgZ, sourcePath);
-                    xe.A8vZiZ.hEjtvZ(xe.KnaehZ, targetPath);
-                    xe.A8vZiZ.__na6d1418037554e03621158fd(null, false);
-                    xe.A8vZiZ.ButXn(createdDate, false);
-                    xe.A8vZiZ.ButXn(modifiedDate, false);
+                    xe.MetadataFileWriter.hEjtvZ(xe.ESVwgZ, sourcePath);
+                    xe.MetadataFileWriter.hEjtvZ(xe.KnaehZ, targetPath);
+                    xe.MetadataFileWriter.__na6d1418037554e03621158fd(null, false);
+                    xe.MetadataFileWriter.ButXn(createdDate, false);
+                    xe.MetadataFileWriter.ButXn(modifiedDate, false);
 
                     // commit Metadata for the active row
-                    xe.A8vZiZ.D9k1V();
+                    xe.MetadataFileWriter.D9k1V();
 
                     // One specific status message is replaced by another once the metadata row has
                     // been written. Any other message is kept.

@@ -737,10 +737,10 @@ namespace ListExport
                     // This assumes the root has at least two child nodes; otherwise a null
                     // reference goes to the catch block and no metadata is written.
                     XmlNodeList nodelist = xDc.DocumentElement.ChildNodes.Item(1).ChildNodes;
-                    if (ExportSettings.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                    if (ExportSettings.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                     {
-                        A8vZiZ.Close();
-                        A8vZiZ = null;
+                        MetadataFileWriter.Close();
+                        MetadataFileWriter = null;
                     }
                     string strXmlFilePath;
                     foreach (XmlElement node in nodelist)
@@ -782,10 +782,10 @@ namespace ListExport
                         WriteItemExport(folderProperty.xmaZdZ(), folderProperty.TqrxlZ(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
                         dictFolderProps.Clear();
                     }
-                    if (ExportSettings.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                    if (ExportSettings.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                     {
-                        A8vZiZ.Close();
-                        A8vZiZ = null;
+                        MetadataFileWriter.Close();
+                        MetadataFileWriter = null;
                     }
                     // If the name is taken and masking is on, an alternate name is made. The file
                     // is written only when it does not exist yet or overwrite is allowed.

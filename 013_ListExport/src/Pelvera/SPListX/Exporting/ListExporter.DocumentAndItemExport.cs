@@ -189,10 +189,10 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Closes any metadata writer left from the previous file, so each
                                 // file gets its own metadata output when per-file metadata is on.
-                                if (hw.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                                if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                                 {
-                                    A8vZiZ.Close();
-                                    A8vZiZ = null;
+                                    MetadataFileWriter.Close();
+                                    MetadataFileWriter = null;
                                 }
 
                                 // This version history loop runs for every version type except
@@ -476,10 +476,10 @@ namespace Pelvera.SPListX.Exporting
                                                 jf+= pl(file.xmaZdZ(), file.TqrxlZ(),
                                                             file.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(), latestPath, jobId, true, null);
 
-                                                      if (hw.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                                                      if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                                                       {
-                                                        A8vZiZ.Close();
-                                                        A8vZiZ = null;
+                                                        MetadataFileWriter.Close();
+                                                        MetadataFileWriter = null;
                                                       }
                                                 }
                                                 
@@ -785,8 +785,8 @@ namespace Pelvera.SPListX.Exporting
 
 
 
-                                            if (A8vZiZ != null)
-                                                ku = A8vZiZ.FileName;
+                                            if (MetadataFileWriter != null)
+                                                ku = MetadataFileWriter.FileName;
                                             else
                                                 ku = hw.Metadata.MetadataFileExportPath;
                                            
@@ -897,8 +897,8 @@ namespace Pelvera.SPListX.Exporting
                                     jf += pl(item.xmaZdZ(), item.TqrxlZ(),
                                             item.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(), exportedPath, jobId, true, item);
 
-                                    if (A8vZiZ != null)
-                                        ku = A8vZiZ.FileName;
+                                    if (MetadataFileWriter != null)
+                                        ku = MetadataFileWriter.FileName;
                                     else
                                         ku = hw.Metadata.MetadataFileExportPath;
 

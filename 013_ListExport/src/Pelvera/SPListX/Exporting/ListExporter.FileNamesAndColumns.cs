@@ -722,44 +722,44 @@ namespace Pelvera.SPListX.Exporting
 		/// </summary>
 		private void CreateExportColumns(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 item)
 		{
-			if (A8vZiZ != null && A8vZiZ.vf8GbZ)
+			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
 			{
 				try
 				{
-					A8vZiZ.AlternateHeaders = hc.AlternateHeaders;
+					MetadataFileWriter.AlternateHeaders = hc.AlternateHeaders;
 
 					// Create the base data columns.
-					hh = A8vZiZ.SA5KrZ(be.ahf(), be.adm(), true);
+					hh = MetadataFileWriter.SA5KrZ(be.ahf(), be.adm(), true);
 					// The third argument is true only for the base columns. The later optional
 					// columns pass false.
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() == 1)
 					{
-						hj = A8vZiZ.SA5KrZ(be.Ђ(), be.adm(), true);
+						hj = MetadataFileWriter.SA5KrZ(be.Ђ(), be.adm(), true);
 					}
 					if (item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						h0iKuZ = A8vZiZ.SA5KrZ(be.azy(), be.adm(), false);
-						hm = A8vZiZ.SA5KrZ(be.aab(), be.adm(), false);
+						h0iKuZ = MetadataFileWriter.SA5KrZ(be.azy(), be.adm(), false);
+						hm = MetadataFileWriter.SA5KrZ(be.aab(), be.adm(), false);
 					}
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						hl = A8vZiZ.SA5KrZ(be.azz(), be.adm(), false);
+						hl = MetadataFileWriter.SA5KrZ(be.azz(), be.adm(), false);
 					}
-					hk = A8vZiZ.SA5KrZ(be.baa(), be.adm(), false);
+					hk = MetadataFileWriter.SA5KrZ(be.baa(), be.adm(), false);
 
 					// Create the permission columns.
 					if (hc.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
 					{
-						hi = A8vZiZ.SA5KrZ(be.ayx(), be.adm(), false);
+						hi = MetadataFileWriter.SA5KrZ(be.ayx(), be.adm(), false);
 
 						if (hc.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = A8vZiZ.SA5KrZ(be.ayy(), be.adm(), false);
+							E9JvAZ = MetadataFileWriter.SA5KrZ(be.ayy(), be.adm(), false);
 						}
 					}
 
 					// Create the metadata columns.
-					A8vZiZ.B9bLt(br3p0Z.bns.GetEnumerator());
+					MetadataFileWriter.B9bLt(br3p0Z.bns.GetEnumerator());
 				}
 				catch (ApplicationException appEx)
 				{
@@ -1097,11 +1097,11 @@ namespace Pelvera.SPListX.Exporting
 						dValue = mq(dValue);
 					}
 
-					A8vZiZ.ButXn(dValue.ToString());
+					MetadataFileWriter.ButXn(dValue.ToString());
 				}
 				else if (string.Equals(columnData.fPbqP, be.azk()))
 				{
-					A8vZiZ.ButXn(mb(columnScope.yo, columnData.tc.ToString()));
+					MetadataFileWriter.ButXn(mb(columnScope.yo, columnData.tc.ToString()));
 				}
 				else if (string.Equals(columnData.fPbqP, be.azl()))
 				{
@@ -1117,7 +1117,7 @@ namespace Pelvera.SPListX.Exporting
 						currencySymbol = columnCulture.NumberFormat.CurrencySymbol;
 					}
 
-					A8vZiZ.ButXn(currencySymbol + be.Ь() + columnData.tc.ToString());
+					MetadataFileWriter.ButXn(currencySymbol + be.Ь() + columnData.tc.ToString());
 				}
 				else if (string.Equals(columnData.fPbqP, be.anf()))
 				{
@@ -1131,11 +1131,11 @@ namespace Pelvera.SPListX.Exporting
 					// If the conversion reports an error, the raw value is written instead.
 					if (string.IsNullOrEmpty(error))
 					{
-						A8vZiZ.ButXn(returnValue);
+						MetadataFileWriter.ButXn(returnValue);
 					}
 					else
 					{
-						A8vZiZ.ButXn(columnData.tc.ToString());
+						MetadataFileWriter.ButXn(columnData.tc.ToString());
 					}
 				}
 				else if (string.Equals(columnData.fPbqP, be.қ()))
@@ -1149,11 +1149,11 @@ namespace Pelvera.SPListX.Exporting
 
 						percentageValue *= 100;
 
-						A8vZiZ.ButXn(string.Format(be.azn(), percentageValue.ToString()));
+						MetadataFileWriter.ButXn(string.Format(be.azn(), percentageValue.ToString()));
 					}
 					else
 					{
-						A8vZiZ.ButXn(columnData.tc.ToString());
+						MetadataFileWriter.ButXn(columnData.tc.ToString());
 					}
 				}
 
@@ -1161,7 +1161,7 @@ namespace Pelvera.SPListX.Exporting
 
 				else
 				{
-					A8vZiZ.ButXn(columnData.tc.ToString());
+					MetadataFileWriter.ButXn(columnData.tc.ToString());
 				}
 			}
 			catch (Exception ex)

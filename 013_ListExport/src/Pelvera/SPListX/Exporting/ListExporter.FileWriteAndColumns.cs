@@ -423,39 +423,39 @@ namespace Pelvera.SPListX.Exporting
         /// </summary>
         void CreateMetadataColumns(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 listInfo)
         {
-            if ((A8vZiZ != null) && (A8vZiZ.vf8GbZ == true))
+            if ((MetadataFileWriter != null) && (MetadataFileWriter.vf8GbZ == true))
             {
                 try
                 {
-                    A8vZiZ.AlternateHeaders = fz.AlternateHeaders;
-                    ge = A8vZiZ.SA5KrZ(b.ar.acl(), b.ar.vn(), true);
+                    MetadataFileWriter.AlternateHeaders = fz.AlternateHeaders;
+                    ge = MetadataFileWriter.SA5KrZ(b.ar.acl(), b.ar.vn(), true);
                     if ((fz.FileOptions.ExportPhysicalFile) && (listInfo.__n44743630dc4ac83e8f128480() == 1))
                     {
-                        gg = A8vZiZ.SA5KrZ(b.ar.acm(), b.ar.vn(), true);
+                        gg = MetadataFileWriter.SA5KrZ(b.ar.acm(), b.ar.vn(), true);
                     }
                     if (listInfo.__n44743630dc4ac83e8f128480() != 1)
                     {
-                        h0iKuZ = A8vZiZ.SA5KrZ(b.ar.acn(), b.ar.vn(), false);
-                        gj = A8vZiZ.SA5KrZ(b.ar.Е(), b.ar.vn(), false);
+                        h0iKuZ = MetadataFileWriter.SA5KrZ(b.ar.acn(), b.ar.vn(), false);
+                        gj = MetadataFileWriter.SA5KrZ(b.ar.Е(), b.ar.vn(), false);
                     }
                     if ((fz.FileOptions.ExportPhysicalFile) && (listInfo.__n44743630dc4ac83e8f128480() != 1))
                     {
-                        gi = A8vZiZ.SA5KrZ(b.ar.aco(), b.ar.vn(), false);
+                        gi = MetadataFileWriter.SA5KrZ(b.ar.aco(), b.ar.vn(), false);
                     }
-                    gh = A8vZiZ.SA5KrZ(b.ar.acp(), b.ar.vn(), false);
+                    gh = MetadataFileWriter.SA5KrZ(b.ar.acp(), b.ar.vn(), false);
 
                     if ((fz.PermissionOptions.ExportPermission) && (ppyWz.__n3bb7b983834f2523ff7a01f9()))
                     {
-                        gf = A8vZiZ.SA5KrZ(b.ar.acq(), b.ar.vn(), false);
+                        gf = MetadataFileWriter.SA5KrZ(b.ar.acq(), b.ar.vn(), false);
                         if (fz.PermissionOptions.CreateInheritedColumn)
                         {
-                            E9JvAZ = A8vZiZ.SA5KrZ(b.ar.acr(), b.ar.vn(), false);
+                            E9JvAZ = MetadataFileWriter.SA5KrZ(b.ar.acr(), b.ar.vn(), false);
                         }
                     }
 
                     // Field columns are added in the order of br3p0Z.azk. WriteMetadataRow writes
                     // cell values in that same order, so both must walk the same collection.
-                    A8vZiZ.B9bLt(br3p0Z.azk.GetEnumerator());
+                    MetadataFileWriter.B9bLt(br3p0Z.azk.GetEnumerator());
                 }
                 catch (System.ApplicationException ex)
                 {
@@ -728,7 +728,7 @@ namespace Pelvera.SPListX.Exporting
         {
             // The sheet writer is created on first use, so CreateMetadataColumns has to run before
             // a row is written.
-            if (A8vZiZ == null)
+            if (MetadataFileWriter == null)
             {
                 qeT5FZ(listInfo, listId);
             }
@@ -736,39 +736,39 @@ namespace Pelvera.SPListX.Exporting
             {
                 if ((fz.PermissionOptions.ExportPermission) && (fz.PermissionOptions.ExportItemPermissions) && (ppyWz.__n3bb7b983834f2523ff7a01f9() == true))
                 {
-                    A8vZiZ.hEjtvZ(gf, gv);
+                    MetadataFileWriter.hEjtvZ(gf, gv);
                     if (fz.PermissionOptions.CreateInheritedColumn)
                     {
                         if (uniqueRoleAssignment)
                         {
-                            A8vZiZ.hEjtvZ(E9JvAZ, b.ar.abm());
+                            MetadataFileWriter.hEjtvZ(E9JvAZ, b.ar.abm());
                         }
                         else
                         {
-                            A8vZiZ.hEjtvZ(E9JvAZ, b.ar.abn());
+                            MetadataFileWriter.hEjtvZ(E9JvAZ, b.ar.abn());
                         }
                     }
                 }
 
                 try
                 {
-                    if ((A8vZiZ != null) && (gb != null))
+                    if ((MetadataFileWriter != null) && (gb != null))
                     {
                         // IsList is false only for type 1. Every other type is written as a list
                         // row.
                         if (listInfo.__n44743630dc4ac83e8f128480() == 1)
                         {
-                            A8vZiZ.IsList = false;
+                            MetadataFileWriter.IsList = false;
                         }
                         else
                         {
-                            A8vZiZ.IsList = true;
+                            MetadataFileWriter.IsList = true;
                         }
-                        A8vZiZ.hEjtvZ(ge, itemPath);
+                        MetadataFileWriter.hEjtvZ(ge, itemPath);
 
                         if ((fz.FileOptions.ExportPhysicalFile) && (listInfo.__n44743630dc4ac83e8f128480() == 1))
                         {
-                            A8vZiZ.hEjtvZ(gg, physicalPath);
+                            MetadataFileWriter.hEjtvZ(gg, physicalPath);
                         }
 
                         if (listInfo.__n44743630dc4ac83e8f128480() != 1)
@@ -777,32 +777,32 @@ namespace Pelvera.SPListX.Exporting
                             // parent path. If the separator is missing, LastIndexOf returns -1 and
                             // Remove throws, which is caught below.
                             itemPath = itemPath.Remove(itemPath.LastIndexOf(b.ar.vp()));
-                            A8vZiZ.hEjtvZ(h0iKuZ, itemPath);
+                            MetadataFileWriter.hEjtvZ(h0iKuZ, itemPath);
                             if (itemValues.Contains(b.ar.abo()))
                             {
-                                A8vZiZ.hEjtvZ(gj, itemValues[b.ar.abo()] != null ? itemValues[b.ar.abo()].ToString() : "");
+                                MetadataFileWriter.hEjtvZ(gj, itemValues[b.ar.abo()] != null ? itemValues[b.ar.abo()].ToString() : "");
                             }
                             else
                             {
-                                A8vZiZ.hEjtvZ(gj, itemValues[b.ar.abp()] != null ? itemValues[b.ar.abp()].ToString() : "");
+                                MetadataFileWriter.hEjtvZ(gj, itemValues[b.ar.abp()] != null ? itemValues[b.ar.abp()].ToString() : "");
                             }
                             // A trailing ';' left by path concatenation is removed.
                             if (fz.FileOptions.ExportPhysicalFile)
                             {
-                                A8vZiZ.hEjtvZ(gi, physicalPath.TrimEnd(new char[1] { ';' }));
+                                MetadataFileWriter.hEjtvZ(gi, physicalPath.TrimEnd(new char[1] { ';' }));
                             }
                         }
                         string fileReference = GetFileReference(propertyValues);
-                        A8vZiZ.hEjtvZ(gh, fileReference);
-                        if (A8vZiZ.vf8GbZ)
+                        MetadataFileWriter.hEjtvZ(gh, fileReference);
+                        if (MetadataFileWriter.vf8GbZ)
                         {
-                            A8vZiZ.__na6d1418037554e03621158fd();
+                            MetadataFileWriter.__na6d1418037554e03621158fd();
                             // ZPW2Q requests a one-off call to kr. The flag is reset right away so
                             // kr runs once per request.
-                            if (A8vZiZ.ZPW2Q)
+                            if (MetadataFileWriter.ZPW2Q)
                             {
-                                kr(drDtpZ.__na125081a0ea7a5c88b26f709(), A8vZiZ.azn);
-                                A8vZiZ.ZPW2Q = false;
+                                kr(drDtpZ.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.azn);
+                                MetadataFileWriter.ZPW2Q = false;
                             }
                             PopulateFieldValues(listInfo, useItemValues, itemValues, propertyValues);
                             ac field;
@@ -826,29 +826,29 @@ namespace Pelvera.SPListX.Exporting
                                                 {
                                                     size = jq(size);
                                                 }
-                                                A8vZiZ.ButXn(size.ToString());
+                                                MetadataFileWriter.ButXn(size.ToString());
                                             }
                                             else if (string.Equals(field.fPbqP, b.ar.abs()) == true)
                                             {
                                                 // Fields of type abs are formatted by ld, with the
                                                 // column passed in for context.
-                                                A8vZiZ.ButXn(ld(column, field.te.ToString()));
+                                                MetadataFileWriter.ButXn(ld(column, field.te.ToString()));
                                             }
                                             else
                                             {
-                                                A8vZiZ.ButXn(field.te.ToString());
+                                                MetadataFileWriter.ButXn(field.te.ToString());
                                             }
                                         }
                                         else
                                         {
-                                            A8vZiZ.ButXn("");
+                                            MetadataFileWriter.ButXn("");
                                         }
                                     }
                                     else
                                     {
                                         // A column with no entry in gb still gets an empty cell,
                                         // so the following cells stay under the right headers.
-                                        A8vZiZ.ButXn("");
+                                        MetadataFileWriter.ButXn("");
                                     }
                                 }
                                 catch (System.Exception ex)
@@ -859,7 +859,7 @@ namespace Pelvera.SPListX.Exporting
                             // dr holds the current column name for error reporting, so it is
                             // cleared when the row is done.
                             dr = "";
-                            A8vZiZ.D9k1V();
+                            MetadataFileWriter.D9k1V();
                             bWxRE = 1;
                             fb++;
                             ec = b.ar.abv();

@@ -22,52 +22,52 @@ namespace Pelvera.SPListX.Exporting
 	{
 		private void InitializeColumns(__n91f896a55e0fb7e0201555a4 context)
 		{
-			if (A8vZiZ != null && A8vZiZ.vf8GbZ)
+			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
 			{
 				try
 				{
-					A8vZiZ.AlternateHeaders = hw.AlternateHeaders;
+					MetadataFileWriter.AlternateHeaders = hw.AlternateHeaders;
 					// Column handles must be created before B9bLt registers the field columns, so
 					// they come first in the output. The third argument differs per column and is
 					// left as each call passes it.
-					ic = A8vZiZ.SA5KrZ(bg.afa(), bg.з(), true);
+					ic = MetadataFileWriter.SA5KrZ(bg.afa(), bg.з(), true);
 					// The physical file path column exists only for libraries (context level 1),
 					// while ih is created only for lists. WriteItem writes to ih without that
 					// check.
 					if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() == 1)
 					{
-						ie = A8vZiZ.SA5KrZ(bg.afe(), bg.з(), true);
+						ie = MetadataFileWriter.SA5KrZ(bg.afe(), bg.з(), true);
 					}
-					h0iKuZ = A8vZiZ.SA5KrZ(bg.brg(), bg.з(), false);
-					ii = A8vZiZ.SA5KrZ(bg.awl(), bg.з(), false);
+					h0iKuZ = MetadataFileWriter.SA5KrZ(bg.brg(), bg.з(), false);
+					ii = MetadataFileWriter.SA5KrZ(bg.awl(), bg.з(), false);
 					if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() != 1)
 					{
 						if (hw.CompressionSettings.EnablePackaging && hw.CompressionSettings.EnableAttachmentPackaging)
 						{
-							ih = A8vZiZ.SA5KrZ(bg.awm(), bg.з(), true);
+							ih = MetadataFileWriter.SA5KrZ(bg.awm(), bg.з(), true);
 						}
 						else
 						{
-							ih = A8vZiZ.SA5KrZ(bg.awm(), bg.з(), false);
+							ih = MetadataFileWriter.SA5KrZ(bg.awm(), bg.з(), false);
 						}
 					}
-					ig = A8vZiZ.SA5KrZ(bg.awn(), bg.з(), false);
+					ig = MetadataFileWriter.SA5KrZ(bg.awn(), bg.з(), false);
 					if (hw.Metadata.MetadataType == MetadataOptions.MetadataTypeOptions.Item && hw.Metadata.ExportMetadataColumns == MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined)
 					{
-						ij = A8vZiZ.SA5KrZ(bg.aax(), bg.alj(), false);
-						ik = A8vZiZ.SA5KrZ(bg.Й(), bg.alj(), false);
-						il = A8vZiZ.SA5KrZ(bg.avc(), bg.aoe(), false);
-						im = A8vZiZ.SA5KrZ(bg.avb(), bg.aoe(), false);
+						ij = MetadataFileWriter.SA5KrZ(bg.aax(), bg.alj(), false);
+						ik = MetadataFileWriter.SA5KrZ(bg.Й(), bg.alj(), false);
+						il = MetadataFileWriter.SA5KrZ(bg.avc(), bg.aoe(), false);
+						im = MetadataFileWriter.SA5KrZ(bg.avb(), bg.aoe(), false);
 					}
 					if (hw.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
 					{
-						id = A8vZiZ.SA5KrZ(bg.auv(), bg.з(), false);
+						id = MetadataFileWriter.SA5KrZ(bg.auv(), bg.з(), false);
 						if (hw.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = A8vZiZ.SA5KrZ(bg.auw(), bg.з(), false);
+							E9JvAZ = MetadataFileWriter.SA5KrZ(bg.auw(), bg.з(), false);
 						}
 					}
-					A8vZiZ.B9bLt(br3p0Z.bqy.GetEnumerator());
+					MetadataFileWriter.B9bLt(br3p0Z.bqy.GetEnumerator());
 				}
 				catch (ApplicationException e)
 				{
@@ -494,11 +494,11 @@ namespace Pelvera.SPListX.Exporting
 					{
 						num = ot(num);
 					}
-					A8vZiZ.ButXn(num.ToString());
+					MetadataFileWriter.ButXn(num.ToString());
 				}
 				else if (string.Equals(column.fPbqP, bg.avm()))
 				{
-					A8vZiZ.ButXn(qm(field, column.wu.ToString()));
+					MetadataFileWriter.ButXn(qm(field, column.wu.ToString()));
 				}
 				else if (string.Equals(column.fPbqP, bg.avn()))
 				{
@@ -518,7 +518,7 @@ namespace Pelvera.SPListX.Exporting
 							currencySymbol = string.Empty;
 						}
 					}
-					A8vZiZ.ButXn(currencySymbol + bg.Ұ() + column.wu.ToString());
+					MetadataFileWriter.ButXn(currencySymbol + bg.Ұ() + column.wu.ToString());
 				}
 				else if (string.Equals(column.fPbqP, bg.avp()))
 				{
@@ -526,11 +526,11 @@ namespace Pelvera.SPListX.Exporting
 					string text = hv.MFcEb().rcq6mZ(ppyWz.__n1953fde343b39b9acb0f4be5(), hv, column.wu.ToString(), drDtpZ, ref error);
 					if (string.IsNullOrEmpty(error))
 					{
-						A8vZiZ.ButXn(text);
+						MetadataFileWriter.ButXn(text);
 					}
 					else
 					{
-						A8vZiZ.ButXn(column.wu.ToString());
+						MetadataFileWriter.ButXn(column.wu.ToString());
 					}
 				}
 				else if (string.Equals(column.fPbqP, bg.alk()))
@@ -542,7 +542,7 @@ namespace Pelvera.SPListX.Exporting
 						// Percentage fields store a fraction, so 0.25 is written through the avq
 						// format as 25. A value that does not parse is written as 0.
 						num2 *= 100.0;
-						A8vZiZ.ButXn(string.Format(bg.avq(), num2.ToString()));
+						MetadataFileWriter.ButXn(string.Format(bg.avq(), num2.ToString()));
 					}
 					else
 					{
@@ -575,7 +575,7 @@ namespace Pelvera.SPListX.Exporting
 								}
 							}
 						}
-						A8vZiZ.ButXn(value2);
+						MetadataFileWriter.ButXn(value2);
 					}
 				}
 				else if (string.Equals(column.fPbqP, bg.aal()))
@@ -589,37 +589,37 @@ namespace Pelvera.SPListX.Exporting
 							text3 = field.rQfWqZ(listItem as __n5b65c8d2f999be42dfda165b);
 							// For list rows (IsList), rich text is HTML-decoded before writing.
 							// Document rows keep the text as stored.
-							if (A8vZiZ.IsList)
+							if (MetadataFileWriter.IsList)
 							{
 								text3 = HttpUtility.HtmlDecode(text3);
 							}
-							A8vZiZ.ButXn(text3);
+							MetadataFileWriter.ButXn(text3);
 						}
 						catch (Exception ex3)
 						{
 							__n0f2a9dcd9667be9004505617.eWkNW().WriteToLog(bg.avu(), bg.avw(), ex3.Message);
-							if (A8vZiZ.IsList)
+							if (MetadataFileWriter.IsList)
 							{
-								A8vZiZ.ButXn(HttpUtility.HtmlDecode(column.wu.ToString()));
+								MetadataFileWriter.ButXn(HttpUtility.HtmlDecode(column.wu.ToString()));
 							}
 							else
 							{
-								A8vZiZ.ButXn(column.wu.ToString());
+								MetadataFileWriter.ButXn(column.wu.ToString());
 							}
 						}
 					}
-					else if (A8vZiZ.IsList)
+					else if (MetadataFileWriter.IsList)
 					{
-						A8vZiZ.ButXn(HttpUtility.HtmlDecode(column.wu.ToString()));
+						MetadataFileWriter.ButXn(HttpUtility.HtmlDecode(column.wu.ToString()));
 					}
 					else
 					{
-						A8vZiZ.ButXn(column.wu.ToString());
+						MetadataFileWriter.ButXn(column.wu.ToString());
 					}
 				}
 				else
 				{
-					A8vZiZ.ButXn(column.wu.ToString());
+					MetadataFileWriter.ButXn(column.wu.ToString());
 				}
 			}
 			catch (Exception ex4)
@@ -633,7 +633,7 @@ namespace Pelvera.SPListX.Exporting
 			StringBuilder stringBuilder = new StringBuilder();
 			// The writer is created on first use, so InitializeColumns must already have assigned
 			// the column handles used below.
-			if (A8vZiZ == null)
+			if (MetadataFileWriter == null)
 			{
 				qeT5FZ(context, guid, "");
 			}
@@ -642,79 +642,79 @@ namespace Pelvera.SPListX.Exporting
 				z9OHQ = new StringBuilder();
 				if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
 				{
-					A8vZiZ.hEjtvZ(id, jh);
+					MetadataFileWriter.hEjtvZ(id, jh);
 					if (hw.PermissionOptions.CreateInheritedColumn)
 					{
 						if (itemUniqueRoleAssignment)
 						{
-							A8vZiZ.hEjtvZ(E9JvAZ, bg.aux());
+							MetadataFileWriter.hEjtvZ(E9JvAZ, bg.aux());
 						}
 						else
 						{
-							A8vZiZ.hEjtvZ(E9JvAZ, bg.auy());
+							MetadataFileWriter.hEjtvZ(E9JvAZ, bg.auy());
 						}
 					}
 				}
 				try
 				{
-					if (A8vZiZ != null && hy != null)
+					if (MetadataFileWriter != null && hy != null)
 					{
 						// Context level 1 is treated as a document library row and any other value
 						// as a list row. This flag controls HTML decoding in WriteColumnValue.
 						if (context.__n44743630dc4ac83e8f128480() == 1)
 						{
-							A8vZiZ.IsList = false;
+							MetadataFileWriter.IsList = false;
 						}
 						else
 						{
-							A8vZiZ.IsList = true;
+							MetadataFileWriter.IsList = true;
 						}
-						A8vZiZ.hEjtvZ(ic, fileUrl);
+						MetadataFileWriter.hEjtvZ(ic, fileUrl);
 						if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() == 1)
 						{
-							A8vZiZ.hEjtvZ(ie, filePath);
+							MetadataFileWriter.hEjtvZ(ie, filePath);
 						}
 						// Cuts fileUrl at its last bg.җ() separator, so the parent part goes to
 						// the h0iKuZ column while the full URL already went to ic. If the
 						// separator is absent, LastIndexOf returns -1 and Remove throws, which the
 						// surrounding catch turns into a failed row.
 						fileUrl = fileUrl.Remove(fileUrl.LastIndexOf(bg.җ()));
-						A8vZiZ.hEjtvZ(h0iKuZ, fileUrl);
+						MetadataFileWriter.hEjtvZ(h0iKuZ, fileUrl);
 						if (fieldValues.Contains(bg.auz()))
 						{
-							A8vZiZ.hEjtvZ(ii, (fieldValues[bg.auz()] != null) ? fieldValues[bg.auz()].ToString() : "");
+							MetadataFileWriter.hEjtvZ(ii, (fieldValues[bg.auz()] != null) ? fieldValues[bg.auz()].ToString() : "");
 						}
 						else
 						{
 							// If neither key is present, the Hashtable indexer returns null and an
 							// empty string is written.
-							A8vZiZ.hEjtvZ(ii, (fieldValues[bg.Г()] != null) ? fieldValues[bg.Г()].ToString() : "");
+							MetadataFileWriter.hEjtvZ(ii, (fieldValues[bg.Г()] != null) ? fieldValues[bg.Г()].ToString() : "");
 						}
-						A8vZiZ.hEjtvZ(ih, filePath);
+						MetadataFileWriter.hEjtvZ(ih, filePath);
 						string value = GetTitle(properties);
-						A8vZiZ.hEjtvZ(ig, value);
+						MetadataFileWriter.hEjtvZ(ig, value);
 						if (hw.Metadata.MetadataType == MetadataOptions.MetadataTypeOptions.Item && hw.Metadata.ExportMetadataColumns == MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined)
 						{
 							string text = string.Empty;
 							string secondDate = string.Empty;
 							GetDates(properties, context, ref text, ref secondDate);
-							A8vZiZ.hEjtvZ(ij, text);
-							A8vZiZ.hEjtvZ(ik, secondDate);
+							MetadataFileWriter.hEjtvZ(ij, text);
+							MetadataFileWriter.hEjtvZ(ik, secondDate);
 							string text2 = string.Empty;
 							string secondUser = string.Empty;
 							GetUsers(properties, ref text2, ref secondUser);
-							A8vZiZ.hEjtvZ(il, text2);
-							A8vZiZ.hEjtvZ(im, secondUser);
+							MetadataFileWriter.hEjtvZ(il, text2);
+							MetadataFileWriter.hEjtvZ(im, secondUser);
 						}
-						if (A8vZiZ.vf8GbZ)
+						if (MetadataFileWriter.vf8GbZ)
 						{
-							A8vZiZ.__na6d1418037554e03621158fd();
+							MetadataFileWriter.__na6d1418037554e03621158fd();
 							// The header row is written once, and the flag is cleared so it is not
 							// repeated.
-							if (A8vZiZ.ZPW2Q)
+							if (MetadataFileWriter.ZPW2Q)
 							{
-								pw(drDtpZ.__na125081a0ea7a5c88b26f709(), A8vZiZ.bqx);
-								A8vZiZ.ZPW2Q = false;
+								pw(drDtpZ.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.bqx);
+								MetadataFileWriter.ZPW2Q = false;
 							}
 							FillColumnValues(context, useFieldValues, fieldValues, properties);
 							ak column;
@@ -736,12 +736,12 @@ namespace Pelvera.SPListX.Exporting
 										}
 										else
 										{
-											A8vZiZ.ButXn("");
+											MetadataFileWriter.ButXn("");
 										}
 									}
 									else
 									{
-										A8vZiZ.ButXn("");
+										MetadataFileWriter.ButXn("");
 									}
 								}
 								catch (Exception ex)
@@ -750,7 +750,7 @@ namespace Pelvera.SPListX.Exporting
 								}
 							}
 							km = "";
-							A8vZiZ.D9k1V();
+							MetadataFileWriter.D9k1V();
 							bWxRE = 1;
 							lw++;
 							if (!string.IsNullOrEmpty(z9OHQ.ToString()))

@@ -14,7 +14,7 @@ namespace Pelvera.SPListX.Exporting
         private void WriteItemXml(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 provider, System.Collections.Hashtable htItemValues, string itemURL, string sFileName, Guid lItemId, System.Collections.Generic.Dictionary<string, string> customValues)
         {
             // The writer is created lazily on first use for this item.
-            if (A8vZiZ == null)
+            if (MetadataFileWriter == null)
             {
                 qeT5FZ(provider, lItemId, "");
             }
@@ -25,19 +25,19 @@ namespace Pelvera.SPListX.Exporting
                 // generic column loop below does not write it a second time.
                 if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
                 {
-                    A8vZiZ.hEjtvZ(id, qb(provider, htItemValues[bg.aac()].ToString()));
-                    A8vZiZ.FBTW2Z.Remove(bg.auv());
+                    MetadataFileWriter.hEjtvZ(id, qb(provider, htItemValues[bg.aac()].ToString()));
+                    MetadataFileWriter.FBTW2Z.Remove(bg.auv());
                     if (hw.PermissionOptions.CreateInheritedColumn)
                     {
-                        A8vZiZ.FBTW2Z.Remove(bg.auw());
+                        MetadataFileWriter.FBTW2Z.Remove(bg.auw());
 
                         if (itemUniqueRoleAssignment)
                         {
-                            A8vZiZ.hEjtvZ(E9JvAZ, bg.aux());
+                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.aux());
                         }
                         else
                         {
-                            A8vZiZ.hEjtvZ(E9JvAZ, bg.auy());
+                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.auy());
                         }
                      }
                 }
@@ -46,18 +46,18 @@ namespace Pelvera.SPListX.Exporting
                 // physical file name written.
                 if (provider.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    A8vZiZ.IsList = false;
+                    MetadataFileWriter.IsList = false;
                 }
                 else
                 {
-                    A8vZiZ.IsList = true;
+                    MetadataFileWriter.IsList = true;
                 }
                 
-                A8vZiZ.hEjtvZ(ic, itemURL);
+                MetadataFileWriter.hEjtvZ(ic, itemURL);
 
                 if (hw.FileOptions.ExportPhysicalFile && provider.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    A8vZiZ.hEjtvZ(ie, sFileName);
+                    MetadataFileWriter.hEjtvZ(ie, sFileName);
                 }
 
                 // Cuts the URL back to its parent by dropping everything from the last separator.
@@ -65,39 +65,39 @@ namespace Pelvera.SPListX.Exporting
                 // so nothing more is written for that item.
                 itemURL = itemURL.Remove(itemURL.LastIndexOf(bg.җ()));
 
-                A8vZiZ.hEjtvZ(h0iKuZ, itemURL);
+                MetadataFileWriter.hEjtvZ(h0iKuZ, itemURL);
                
                 // The value comes from the bg.auz() key when present; otherwise the bg.Г() key is
                 // used. A null value in either becomes an empty string.
                 if (htItemValues.Contains(bg.auz()))
                 {
-                    A8vZiZ.hEjtvZ(ii, htItemValues[bg.auz()] != null ? htItemValues[bg.auz()].ToString() : "");
+                    MetadataFileWriter.hEjtvZ(ii, htItemValues[bg.auz()] != null ? htItemValues[bg.auz()].ToString() : "");
                 }
                 else
                 {
-                    A8vZiZ.hEjtvZ(ii,
+                    MetadataFileWriter.hEjtvZ(ii,
                                     htItemValues[bg.Г()]
                                         != null ? htItemValues[bg.Г()].ToString() : "");
                 }
 
                     // Trailing ';' characters are trimmed from the file name. Example: "a.docx;;"
                     // is written as "a.docx".
-                    A8vZiZ.hEjtvZ(ih, sFileName.TrimEnd(new char[] { ';' }));
+                    MetadataFileWriter.hEjtvZ(ih, sFileName.TrimEnd(new char[] { ';' }));
 
-                if (A8vZiZ.vf8GbZ)
+                if (MetadataFileWriter.vf8GbZ)
                 {
                     // Columns in bqw have already been written as fixed fields above, so they are
                     // dropped from FBTW2Z. This keeps them out of the per-column loop and stops
                     // duplicate values.
-                    foreach (string item in A8vZiZ.bqw)
+                    foreach (string item in MetadataFileWriter.bqw)
                     {
-                        if (A8vZiZ.FBTW2Z.Contains(item))
+                        if (MetadataFileWriter.FBTW2Z.Contains(item))
                         {
-                            A8vZiZ.FBTW2Z.Remove(item);
+                            MetadataFileWriter.FBTW2Z.Remove(item);
                         }
                     }
 
-                    A8vZiZ.hEjtvZ(ig, customValues[bg.ava()]);
+                    MetadataFileWriter.hEjtvZ(ig, customValues[bg.ava()]);
 
                     if ((hw.Metadata.MetadataType == Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataType.CreateAndManageSiteMetadata) &&
                            (hw.Metadata.ExportMetadataColumns == Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined))
@@ -169,18 +169,18 @@ namespace Pelvera.SPListX.Exporting
                         // All four fields are always written in this order, even when a key was
                         // missing. Missing keys keep the bg.Ұ() default, so column positions stay
                         // aligned.
-                        A8vZiZ.hEjtvZ(ij, customCreateformat);
-                        A8vZiZ.hEjtvZ(ik, customManageformat);
-                        A8vZiZ.hEjtvZ(il, customConfigureformat);
-                        A8vZiZ.hEjtvZ(im, customReadFormat);
+                        MetadataFileWriter.hEjtvZ(ij, customCreateformat);
+                        MetadataFileWriter.hEjtvZ(ik, customManageformat);
+                        MetadataFileWriter.hEjtvZ(il, customConfigureformat);
+                        MetadataFileWriter.hEjtvZ(im, customReadFormat);
                     }
 
-                    A8vZiZ.__na6d1418037554e03621158fd();
+                    MetadataFileWriter.__na6d1418037554e03621158fd();
 
                     // Exactly one value is written per column in FBTW2Z, in its order. Columns
                     // absent from customValues get the bg.Ұ() default, so every row has the same
                     // column count as the header.
-                    foreach (string itemCol in A8vZiZ.FBTW2Z)
+                    foreach (string itemCol in MetadataFileWriter.FBTW2Z)
                     {
                         if (customValues.Keys.Contains(itemCol))
                         {
@@ -207,11 +207,11 @@ namespace Pelvera.SPListX.Exporting
                                     {
                                         configCustpermissionFormat = customValues[itemCol];
                                     }
-                                    A8vZiZ.ButXn(configCustpermissionFormat);
+                                    MetadataFileWriter.ButXn(configCustpermissionFormat);
                                 }
                                 else
                                 {
-                                    A8vZiZ.ButXn(customValues[itemCol]);
+                                    MetadataFileWriter.ButXn(customValues[itemCol]);
                                 }
                             }
                             else if (itemCol.Equals(bg.aax(), StringComparison.InvariantCultureIgnoreCase))
@@ -227,26 +227,26 @@ namespace Pelvera.SPListX.Exporting
                                 }
                                 if (matchingNode != null)
                                 {
-                                    A8vZiZ.ButXn(this.ng(matchingNode.customFormat,
+                                    MetadataFileWriter.ButXn(this.ng(matchingNode.customFormat,
                                         customValues[itemCol]));
                                 }
                                 else
                                 {
-                                    A8vZiZ.ButXn(customValues[itemCol]);
+                                    MetadataFileWriter.ButXn(customValues[itemCol]);
                                 }
                             }
                             else 
                             {
-                                A8vZiZ.ButXn(customValues[itemCol]);
+                                MetadataFileWriter.ButXn(customValues[itemCol]);
                             }
                         }
                         else
                         {
-                            A8vZiZ.ButXn(bg.Ұ());
+                            MetadataFileWriter.ButXn(bg.Ұ());
                         }
                     }
 
-                    A8vZiZ.D9k1V();
+                    MetadataFileWriter.D9k1V();
                 }
             }
             catch (System.Exception exc)
@@ -1068,20 +1068,20 @@ namespace Pelvera.SPListX.Exporting
                         // Before each view, XewKZ is reset and the writer is closed and cleared,
                         // so mBsTm opens a fresh writer for that view.
                         XewKZ = 0;
-                        if (A8vZiZ != null)
+                        if (MetadataFileWriter != null)
                         {
-                            A8vZiZ.Close();
-                            A8vZiZ = null;
+                            MetadataFileWriter.Close();
+                            MetadataFileWriter = null;
                         }
 
                         // View numbers start at 1. The result returned is that of the last view
                         // written.
                         blnReturn = this.mBsTm(sItemUrl, sListUrl, bFolder, lfileSize, gItemId, columns, new ah(++viewNumber, gContentId));
 
-                        if (A8vZiZ != null)
+                        if (MetadataFileWriter != null)
                         {
-                            A8vZiZ.Close();
-                            A8vZiZ = null;
+                            MetadataFileWriter.Close();
+                            MetadataFileWriter = null;
                         }
                     }
                 }

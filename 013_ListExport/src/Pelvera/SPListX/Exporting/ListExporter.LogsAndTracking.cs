@@ -290,8 +290,8 @@ namespace Pelvera.SPListX.Exporting
                 // the open file's name, then the metadata export path.
                 if (hw.FileOptions.ExportPhysicalFile)
                     path = ku;
-                else if (A8vZiZ != null && A8vZiZ.FileName != null)
-                    path = A8vZiZ.FileName;
+                else if (MetadataFileWriter != null && MetadataFileWriter.FileName != null)
+                    path = MetadataFileWriter.FileName;
                 else
                     path = hw.Metadata.MetadataFileExportPath;
 

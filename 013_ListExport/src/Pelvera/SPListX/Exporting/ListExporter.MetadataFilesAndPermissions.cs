@@ -193,17 +193,17 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // Any writer left open from a previous list is closed before a new
                                 // one replaces it, so the earlier file is flushed and released.
-                                if (A8vZiZ != null)
+                                if (MetadataFileWriter != null)
                                 {
                                     {
-                                        A8vZiZ.Close();
-                                        A8vZiZ = null;
+                                        MetadataFileWriter.Close();
+                                        MetadataFileWriter = null;
                                     }
                                 }
                                 try
                                 {
                                     {
-                                        // Any format not listed leaves A8vZiZ null. The later
+                                        // Any format not listed leaves MetadataFileWriter null. The later
                                         // calls on it would then throw and be caught, with the
                                         // message stored in iq.
                                         switch (hw.Metadata.MetadataFileFormat)
@@ -211,7 +211,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.CSV:
                                                 {
                                                     {
-                                                        A8vZiZ = new aj(this);
+                                                        MetadataFileWriter = new aj(this);
                                                     }
                                                     break;
                                                 }
@@ -219,7 +219,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.MDB:
                                                 {
                                                     {
-                                                        A8vZiZ = new iks19Z(this);
+                                                        MetadataFileWriter = new iks19Z(this);
                                                     }
                                                     break;
                                                 }
@@ -234,13 +234,13 @@ namespace Pelvera.SPListX.Exporting
                                                         if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
                                                         {
                                                             {
-                                                                A8vZiZ = new imJFq(this);
+                                                                MetadataFileWriter = new imJFq(this);
                                                             }
                                                         }
                                                         else
                                                         {
                                                             {
-                                                                A8vZiZ = new Mou8UZ(this);
+                                                                MetadataFileWriter = new Mou8UZ(this);
                                                             }
                                                         }
                                                     }
@@ -250,7 +250,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.XML:
                                                 {
                                                     {
-                                                        A8vZiZ = new jeeGe(this);
+                                                        MetadataFileWriter = new jeeGe(this);
                                                     }
                                                     break;
                                                 }
@@ -258,7 +258,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.XMLDTD:
                                                 {
                                                     {
-                                                        A8vZiZ = new NaK7n(this);
+                                                        MetadataFileWriter = new NaK7n(this);
                                                     }
                                                     break;
                                                 }
@@ -366,7 +366,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (hw.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFilePath))
                                         {
                                             {
-                                                A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, hw.__n092b58ae8835945738faf618());
+                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, hw.__n092b58ae8835945738faf618());
                                                 ph(list);
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
@@ -384,13 +384,13 @@ namespace Pelvera.SPListX.Exporting
                                                 // CreateNew fails if the file already exists. That
                                                 // failure is caught below, and its message ends up
                                                 // in iq.
-                                                A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, hw.__n092b58ae8835945738faf618());
+                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, hw.__n092b58ae8835945738faf618());
                                                 // A new file restarts both row counters at 1.
-                                                A8vZiZ.bqx = 1;
+                                                MetadataFileWriter.bqx = 1;
                                                 OpPMz = 1;
                                                 ph(list);
                                                 var relativePath = null as string;
-                                                lh = A8vZiZ.FileName;
+                                                lh = MetadataFileWriter.FileName;
                                                 if (!string.IsNullOrEmpty(NAS0d))
                                                 {
                                                     {
@@ -408,7 +408,7 @@ namespace Pelvera.SPListX.Exporting
                                                         }
                                                     }
                                                 }
-                                                oENLoZ(list.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, metadataFileName, viewId, relativePath);
+                                                oENLoZ(list.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, metadataFileName, viewId, relativePath);
                                                 if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                 {
                                                     {
@@ -419,19 +419,19 @@ namespace Pelvera.SPListX.Exporting
                                                 }
                                             }
                                         }
-                                        lYCbiZ = A8vZiZ.FileName;
+                                        lYCbiZ = MetadataFileWriter.FileName;
                                         listViewInformation.AvailableColumns = metadataColumns;
-                                        listViewInformation.MetadataPath = A8vZiZ.FileName;
+                                        listViewInformation.MetadataPath = MetadataFileWriter.FileName;
                                         listViewInformation.ViewName = viewName ?? string.Empty;
                                         // Each metadata file is recorded only once in li, even
                                         // when several views write to the same file.
-                                        if (!li.Exists((ListViewInformation item) => item.MetadataPath.Equals(A8vZiZ.FileName)))
+                                        if (!li.Exists((ListViewInformation item) => item.MetadataPath.Equals(MetadataFileWriter.FileName)))
                                         {
                                             {
                                                 li.Add(listViewInformation);
                                             }
                                         }
-                                        M4gJ8.Add(A8vZiZ.FileName);
+                                        M4gJ8.Add(MetadataFileWriter.FileName);
                                         lu++;
                                         iq = kn;
                                         // Permissions are written only when the connection reports
@@ -516,11 +516,11 @@ namespace Pelvera.SPListX.Exporting
                         if (a.l.dt(hw.Metadata.MetadataFileExportPath))
                         {
                             {
-                                if (A8vZiZ != null)
+                                if (MetadataFileWriter != null)
                                 {
                                     {
-                                        A8vZiZ.Close();
-                                        A8vZiZ = null;
+                                        MetadataFileWriter.Close();
+                                        MetadataFileWriter = null;
                                     }
                                 }
                                 try
@@ -531,7 +531,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.CSV:
                                                 {
                                                     {
-                                                        A8vZiZ = new aj(this);
+                                                        MetadataFileWriter = new aj(this);
                                                     }
                                                     break;
                                                 }
@@ -539,7 +539,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.MDB:
                                                 {
                                                     {
-                                                        A8vZiZ = new iks19Z(this);
+                                                        MetadataFileWriter = new iks19Z(this);
                                                     }
                                                     break;
                                                 }
@@ -550,13 +550,13 @@ namespace Pelvera.SPListX.Exporting
                                                         if (ZLQ3L == bg.aex() && !hw.SearchRuleSettings.EnableSearchBuffering)
                                                         {
                                                             {
-                                                                A8vZiZ = new imJFq(this);
+                                                                MetadataFileWriter = new imJFq(this);
                                                             }
                                                         }
                                                         else
                                                         {
                                                             {
-                                                                A8vZiZ = new Mou8UZ(this);
+                                                                MetadataFileWriter = new Mou8UZ(this);
                                                             }
                                                         }
                                                     }
@@ -566,7 +566,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.XML:
                                                 {
                                                     {
-                                                        A8vZiZ = new jeeGe(this);
+                                                        MetadataFileWriter = new jeeGe(this);
                                                     }
                                                     break;
                                                 }
@@ -574,7 +574,7 @@ namespace Pelvera.SPListX.Exporting
                                             case MetadataOptions.MetadataFileType.XMLDTD:
                                                 {
                                                     {
-                                                        A8vZiZ = new NaK7n(this);
+                                                        MetadataFileWriter = new NaK7n(this);
                                                     }
                                                     break;
                                                 }
@@ -618,8 +618,8 @@ namespace Pelvera.SPListX.Exporting
                                         if (System.IO.File.Exists(metadataFilePath) && oq(list.__na125081a0ea7a5c88b26f709(), System.Guid.Empty, metadataFilePath))
                                         {
                                             {
-                                                A8vZiZ.bqx = OpPMz;
-                                                A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, hu, list.BYp5WZ(), System.IO.FileMode.Open, true, QjnIy);
+                                                MetadataFileWriter.bqx = OpPMz;
+                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, hu, list.BYp5WZ(), System.IO.FileMode.Open, true, QjnIy);
                                                 ph(list);
                                             }
                                         }
@@ -637,7 +637,7 @@ namespace Pelvera.SPListX.Exporting
                                                         if (hw.Metadata.AppendMetadataFile)
                                                         {
                                                             {
-                                                                A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, ZLQ3L);
+                                                                MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.Append, true, ZLQ3L);
                                                                 ph(list);
                                                             }
                                                         }
@@ -648,13 +648,13 @@ namespace Pelvera.SPListX.Exporting
                                                                 {
                                                                     // CreateNew with the overwrite flag set makes the
                                                                     // writer replace the existing file.
-                                                                    A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
+                                                                    MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
                                                                     ph(list);
                                                                 }
                                                             }
                                                         }
                                                         var relativePath = null as string;
-                                                        lh = A8vZiZ.FileName;
+                                                        lh = MetadataFileWriter.FileName;
                                                         if (!string.IsNullOrEmpty(NAS0d))
                                                         {
                                                             {
@@ -668,7 +668,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
@@ -682,10 +682,10 @@ namespace Pelvera.SPListX.Exporting
                                                 else
                                                 {
                                                     {
-                                                        A8vZiZ.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
+                                                        MetadataFileWriter.Open(hw.Metadata.MetadataFileExportPath, metadataFileName, list.BYp5WZ(), System.IO.FileMode.CreateNew, true, ZLQ3L);
                                                         ph(list);
                                                         var relativePath = null as string;
-                                                        lh = A8vZiZ.FileName;
+                                                        lh = MetadataFileWriter.FileName;
                                                         if (!string.IsNullOrEmpty(NAS0d))
                                                         {
                                                             {
@@ -699,7 +699,7 @@ namespace Pelvera.SPListX.Exporting
                                                                 }
                                                             }
                                                         }
-                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, metadataFileName, System.Guid.Empty, relativePath);
+                                                        oENLoZ(list.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, metadataFileName, System.Guid.Empty, relativePath);
                                                         if (hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML || hw.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XMLDTD)
                                                         {
                                                             {
@@ -712,7 +712,7 @@ namespace Pelvera.SPListX.Exporting
                                                 }
                                             }
                                         }
-                                        lYCbiZ = A8vZiZ.FileName;
+                                        lYCbiZ = MetadataFileWriter.FileName;
                                         // This overload resets the list of view information
                                         // instead of adding to it, so earlier entries are
                                         // discarded.
@@ -780,61 +780,61 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.PermissionOptions.ExportSitePermissions)
                     {
                         {
-                            A8vZiZ.hEjtvZ(ic, list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
-                            A8vZiZ.hEjtvZ(ie, ia);
-                            A8vZiZ.hEjtvZ(id, qa(true, false, list));
+                            MetadataFileWriter.hEjtvZ(ic, list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
+                            MetadataFileWriter.hEjtvZ(ie, ia);
+                            MetadataFileWriter.hEjtvZ(id, qa(true, false, list));
                             if (hw.PermissionOptions.CreateInheritedColumn)
                             {
                                 {
                                     if (siteandlistuniqueRoleAssignment)
                                     {
                                         {
-                                            A8vZiZ.hEjtvZ(E9JvAZ, bg.aux());
+                                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.aux());
                                         }
                                     }
                                     else
                                     {
                                         {
-                                            A8vZiZ.hEjtvZ(E9JvAZ, bg.auy());
+                                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.auy());
                                         }
                                     }
                                 }
                             }
                             // The values must be set before the row is committed by these two
                             // calls. The fields are cleared only after the commit.
-                            A8vZiZ.__na6d1418037554e03621158fd();
-                            A8vZiZ.D9k1V();
-                            A8vZiZ.hEjtvZ(id, "");
-                            A8vZiZ.hEjtvZ(E9JvAZ, "");
+                            MetadataFileWriter.__na6d1418037554e03621158fd();
+                            MetadataFileWriter.D9k1V();
+                            MetadataFileWriter.hEjtvZ(id, "");
+                            MetadataFileWriter.hEjtvZ(E9JvAZ, "");
                         }
                     }
                     if (hw.PermissionOptions.ExportListPermissions)
                     {
                         {
-                            A8vZiZ.hEjtvZ(ic, list.__na125081a0ea7a5c88b26f709());
-                            A8vZiZ.hEjtvZ(ie, ia);
-                            A8vZiZ.hEjtvZ(id, qa(false, true, list));
+                            MetadataFileWriter.hEjtvZ(ic, list.__na125081a0ea7a5c88b26f709());
+                            MetadataFileWriter.hEjtvZ(ie, ia);
+                            MetadataFileWriter.hEjtvZ(id, qa(false, true, list));
                             if (hw.PermissionOptions.CreateInheritedColumn)
                             {
                                 {
                                     if (siteandlistuniqueRoleAssignment)
                                     {
                                         {
-                                            A8vZiZ.hEjtvZ(E9JvAZ, bg.aux());
+                                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.aux());
                                         }
                                     }
                                     else
                                     {
                                         {
-                                            A8vZiZ.hEjtvZ(E9JvAZ, bg.auy());
+                                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.auy());
                                         }
                                     }
                                 }
                             }
-                            A8vZiZ.__na6d1418037554e03621158fd();
-                            A8vZiZ.D9k1V();
-                            A8vZiZ.hEjtvZ(id, "");
-                            A8vZiZ.hEjtvZ(E9JvAZ, "");
+                            MetadataFileWriter.__na6d1418037554e03621158fd();
+                            MetadataFileWriter.D9k1V();
+                            MetadataFileWriter.hEjtvZ(id, "");
+                            MetadataFileWriter.hEjtvZ(E9JvAZ, "");
                         }
                     }
                 }
@@ -934,11 +934,11 @@ namespace Pelvera.SPListX.Exporting
                     re();
                 }
             }
-            if (A8vZiZ != null)
+            if (MetadataFileWriter != null)
             {
                 {
-                    A8vZiZ.Close();
-                    A8vZiZ = null;
+                    MetadataFileWriter.Close();
+                    MetadataFileWriter = null;
                 }
             }
             if (columnSet != null)

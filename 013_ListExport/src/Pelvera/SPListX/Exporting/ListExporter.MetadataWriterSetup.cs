@@ -23,30 +23,30 @@ namespace Pelvera.SPListX.Exporting
 						switch (st.hw.Metadata.MetadataFileFormat)
 						{
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.CSV:
-								st.A8vZiZ = new aj((IMetadataTracker)st);
+								st.MetadataFileWriter = new aj((IMetadataTracker)st);
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.MDB:
-								st.A8vZiZ = new iks19Z((IMetadataTracker)st);
+								st.MetadataFileWriter = new iks19Z((IMetadataTracker)st);
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XLSX:
 								// The buffered writer is used unless this run matches the value
 								// from bg.aex() and search buffering is off; a new metadata format
-								// needs its own case here, otherwise A8vZiZ keeps whatever it held
+								// needs its own case here, otherwise MetadataFileWriter keeps whatever it held
 								// before.
 								if ((st.ZLQ3L == bg.aex()) && (!(st.hw.SearchRuleSettings.EnableSearchBuffering)))
 								{
-									st.A8vZiZ = new imJFq((IMetadataTracker)st);
+									st.MetadataFileWriter = new imJFq((IMetadataTracker)st);
 								}
 								else
 								{
-									st.A8vZiZ = new Mou8UZ(st);
+									st.MetadataFileWriter = new Mou8UZ(st);
 								}
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XML:
-								st.A8vZiZ = new jeeGe((IMetadataTracker)st);
+								st.MetadataFileWriter = new jeeGe((IMetadataTracker)st);
 								break;
 							case Pelvera.SPListX.Exporting.Model.MetadataOptions.MetadataFileType.XMLDTD:
-								st.A8vZiZ = new NaK7n((IMetadataTracker)st);
+								st.MetadataFileWriter = new NaK7n((IMetadataTracker)st);
 								break;
 						}
 						string metadataFileName = bg.aey();
@@ -55,38 +55,38 @@ namespace Pelvera.SPListX.Exporting
 						// QjnIy, so the next branch's append case is never reached.
 						if (File.Exists(pathFromSourceToMetadata) && (st.hw.Metadata.AppendMetadataFile))
 						{
-							st.A8vZiZ.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.Open, true, st.QjnIy);
+							st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.Open, true, st.QjnIy);
 						}
 						else if (File.Exists(pathFromSourceToMetadata))
 						{
 							if (st.hw.Metadata.AppendMetadataFile)
 							{
-								st.A8vZiZ.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.Append, true, st.ZLQ3L);
+								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.Append, true, st.ZLQ3L);
 							}
 							else if (st.hw.Metadata.OverwriteMetadataFile)
 							{
-								st.A8vZiZ.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.ZLQ3L);
+								st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.ZLQ3L);
 							}
 						}
 						else
 						{
-							st.A8vZiZ.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.ZLQ3L);
+							st.MetadataFileWriter.Open(st.hw.Metadata.MetadataFileExportPath, metadataFileName, "", FileMode.CreateNew, true, st.ZLQ3L);
 						}
 
 						// The two header columns from afa and, when physical files are exported,
 						// afe must be registered before B9bLt runs; afe is inserted at index 1 so
 						// it sits second in the header list.
-						if (st.A8vZiZ != null)
+						if (st.MetadataFileWriter != null)
 						{
 							List<string> lstMetadataHeaders = new List<string>() { bg.afa(), bg.afb(), bg.afc() };
-							st.ESVwgZ = st.A8vZiZ.SA5KrZ(bg.afa(), bg.afd(), true);
+							st.ESVwgZ = st.MetadataFileWriter.SA5KrZ(bg.afa(), bg.afd(), true);
 							if (st.hw.FileOptions.ExportPhysicalFile)
 							{
 								lstMetadataHeaders.Insert(1, bg.afe());
-								st.KnaehZ = st.A8vZiZ.SA5KrZ(bg.afe(), bg.afd(), true);
+								st.KnaehZ = st.MetadataFileWriter.SA5KrZ(bg.afe(), bg.afd(), true);
 							}
-							st.A8vZiZ.FBTW2Z = lstMetadataHeaders;
-							st.A8vZiZ.B9bLt(null);
+							st.MetadataFileWriter.FBTW2Z = lstMetadataHeaders;
+							st.MetadataFileWriter.B9bLt(null);
 						}
 					}
 					catch (Exception caught)
@@ -111,12 +111,12 @@ namespace Pelvera.SPListX.Exporting
 				{
 					// Values go to the columns registered in PrepareMetadataExporter, so KnaehZ is
 					// only set when physical files are exported.
-					st.A8vZiZ.hEjtvZ(st.ESVwgZ, numParam1);
-					st.A8vZiZ.hEjtvZ(st.KnaehZ, numParam2);
-					st.A8vZiZ.__na6d1418037554e03621158fd();
-					st.A8vZiZ.ButXn(strParam1);
-					st.A8vZiZ.ButXn(strParam2);
-					st.A8vZiZ.D9k1V();
+					st.MetadataFileWriter.hEjtvZ(st.ESVwgZ, numParam1);
+					st.MetadataFileWriter.hEjtvZ(st.KnaehZ, numParam2);
+					st.MetadataFileWriter.__na6d1418037554e03621158fd();
+					st.MetadataFileWriter.ButXn(strParam1);
+					st.MetadataFileWriter.ButXn(strParam2);
+					st.MetadataFileWriter.D9k1V();
 					// Only the status from aeu is replaced by aev; any other status set earlier is
 					// kept.
 					if (st.kx.Equals(bg.aeu()))

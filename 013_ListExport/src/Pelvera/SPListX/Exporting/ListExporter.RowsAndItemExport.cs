@@ -46,10 +46,10 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Only one metadata writer is open at a time, so the previous one is
                         // closed before a new one is chosen.
-                        if (this.A8vZiZ != null)
+                        if (this.MetadataFileWriter != null)
                         {
-                            this.A8vZiZ.Close();
-                            this.A8vZiZ = null;
+                            this.MetadataFileWriter.Close();
+                            this.MetadataFileWriter = null;
                         }
 
 
@@ -59,25 +59,25 @@ namespace Pelvera.SPListX.Exporting
                             switch (this.fz.Metadata.MetadataFileFormat)
                             {
                                 case Model.MetadataOptions.MetadataFileType.CSV:
-                                    this.A8vZiZ = new ab(this);
+                                    this.MetadataFileWriter = new ab(this);
                                     break;
                                 case Model.MetadataOptions.MetadataFileType.MDB:
-                                    this.A8vZiZ = new iks19Z(this);
+                                    this.MetadataFileWriter = new iks19Z(this);
                                     break;
                                 case Model.MetadataOptions.MetadataFileType.XLSX:
                                     // imJFq is used only when ZLQ3L equals b.ar.bam() and search
                                     // buffering is off. Every other XLSX case uses Mou8UZ.
                                     if (this.ZLQ3L == b.ar.bam() && !this.fz.SearchRuleSettings.EnableSearchBuffering)
                                     {
-                                        this.A8vZiZ = new imJFq(this);
+                                        this.MetadataFileWriter = new imJFq(this);
                                     }
                                     else
                                     {
-                                        this.A8vZiZ = new Mou8UZ(this);
+                                        this.MetadataFileWriter = new Mou8UZ(this);
                                     }
                                     break;
                                 case Model.MetadataOptions.MetadataFileType.XML:
-                                    this.A8vZiZ = new NaK7n(this);
+                                    this.MetadataFileWriter = new NaK7n(this);
                                     break;
                                 default:
                                     break;
@@ -113,20 +113,20 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 // Unlike the two branches below, this branch does not set em, call
                                 // oENLoZ or write the field definition file.
-                                this.A8vZiZ.azn = this.OpPMz;
-                                this.A8vZiZ.Open(this.fz.Metadata.MetadataFileExportPath, this.fv, p_list.BYp5WZ(), FileMode.Open, true, this.QjnIy);
+                                this.MetadataFileWriter.azn = this.OpPMz;
+                                this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, this.fv, p_list.BYp5WZ(), FileMode.Open, true, this.QjnIy);
                                 this.ke(p_list);
                             }
                             else if (File.Exists(metadataFilePath))
                             {
                                 if (this.fz.Metadata.AppendMetadataFile)
                                 {
-                                    this.A8vZiZ.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.Append, true, this.ZLQ3L);
+                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.Append, true, this.ZLQ3L);
                                     this.ke(p_list);
                                 }
                                 else if (this.fz.Metadata.OverwriteMetadataFile)
                                 {
-                                    this.A8vZiZ.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.ZLQ3L);
+                                    this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.ZLQ3L);
                                     this.ke(p_list);
                                 }
                                 // sourceName keeps the part of NAS0d after the first b.ar.м() and
@@ -135,7 +135,7 @@ namespace Pelvera.SPListX.Exporting
                                 // substring at 0, so the whole string is kept. When the second is
                                 // absent, nothing is cut.
                                 String sourceName = null;
-                                this.em = this.A8vZiZ.FileName;
+                                this.em = this.MetadataFileWriter.FileName;
                                 if (!String.IsNullOrEmpty(this.NAS0d))
                                 {
                                     sourceName = this.NAS0d.Substring(this.NAS0d.IndexOf(b.ar.м()) + 1);
@@ -145,7 +145,7 @@ namespace Pelvera.SPListX.Exporting
                                         sourceName = sourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.A8vZiZ.FileName, metadataFileName, Guid.Empty, sourceName);
+                                this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, sourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.br3p0Z.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
@@ -155,10 +155,10 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                this.A8vZiZ.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.ZLQ3L);
+                                this.MetadataFileWriter.Open(this.fz.Metadata.MetadataFileExportPath, metadataFileName, p_list.BYp5WZ(), FileMode.CreateNew, true, this.ZLQ3L);
                                 this.ke(p_list);
                                 String newSourceName = null;
-                                this.em = this.A8vZiZ.FileName;
+                                this.em = this.MetadataFileWriter.FileName;
                                 if (!String.IsNullOrEmpty(this.NAS0d))
                                 {
                                     newSourceName = this.NAS0d.Substring(this.NAS0d.IndexOf(b.ar.м()) + 1);
@@ -168,7 +168,7 @@ namespace Pelvera.SPListX.Exporting
                                         newSourceName = newSourceName.Remove(separatorIndex);
                                     }
                                 }
-                                this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.A8vZiZ.FileName, metadataFileName, Guid.Empty, newSourceName);
+                                this.oENLoZ(p_list.__na125081a0ea7a5c88b26f709(), this.MetadataFileWriter.FileName, metadataFileName, Guid.Empty, newSourceName);
                                 if (this.fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d definitionWriter = new d(this.br3p0Z.Vhpkg, this.fz.Metadata.MetadataFileExportPath, metadataFileName);
@@ -177,7 +177,7 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
                             }
-                            this.lYCbiZ = this.A8vZiZ.FileName;
+                            this.lYCbiZ = this.MetadataFileWriter.FileName;
                             this.en = new List<Model.ListViewInformation>();
                             this.ez++;
                             this.gl = this.ds;
@@ -229,41 +229,41 @@ namespace Pelvera.SPListX.Exporting
            {
                if (this.fz.PermissionOptions.ExportSitePermissions)
                {
-                   this.A8vZiZ.hEjtvZ(this.ge, p_list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
-                   this.A8vZiZ.hEjtvZ(this.gg, this.gc);
-                   this.A8vZiZ.hEjtvZ(this.gf, this.kv(true, false, p_list));
+                   this.MetadataFileWriter.hEjtvZ(this.ge, p_list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
+                   this.MetadataFileWriter.hEjtvZ(this.gg, this.gc);
+                   this.MetadataFileWriter.hEjtvZ(this.gf, this.kv(true, false, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
                    {
                        // uniqueRoleAssignment is read after kv has run for this scope.
                        if (uniqueRoleAssignment)
-                           this.A8vZiZ.hEjtvZ(this.E9JvAZ, b.ar.abm());
+                           this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, b.ar.abm());
                        else
-                           this.A8vZiZ.hEjtvZ(this.E9JvAZ, b.ar.abn());
+                           this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, b.ar.abn());
                    }
-                   this.A8vZiZ.__na6d1418037554e03621158fd();
-                   this.A8vZiZ.D9k1V();
-                   // gf and E9JvAZ are cleared after the row so later rows written through A8vZiZ
+                   this.MetadataFileWriter.__na6d1418037554e03621158fd();
+                   this.MetadataFileWriter.D9k1V();
+                   // gf and E9JvAZ are cleared after the row so later rows written through MetadataFileWriter
                    // do not carry this row's permission text. ge and gg are overwritten by the
                    // next row instead.
-                   this.A8vZiZ.hEjtvZ(this.gf, "");
-                   this.A8vZiZ.hEjtvZ(this.E9JvAZ, "");
+                   this.MetadataFileWriter.hEjtvZ(this.gf, "");
+                   this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, "");
                }
                if (this.fz.PermissionOptions.ExportListPermissions)
                {
-                   this.A8vZiZ.hEjtvZ(this.ge, p_list.__na125081a0ea7a5c88b26f709());
-                   this.A8vZiZ.hEjtvZ(this.gg, this.gc);
-                   this.A8vZiZ.hEjtvZ(this.gf, this.kv(false, true, p_list));
+                   this.MetadataFileWriter.hEjtvZ(this.ge, p_list.__na125081a0ea7a5c88b26f709());
+                   this.MetadataFileWriter.hEjtvZ(this.gg, this.gc);
+                   this.MetadataFileWriter.hEjtvZ(this.gf, this.kv(false, true, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
                    {
                        if (uniqueRoleAssignment)
-                           this.A8vZiZ.hEjtvZ(this.E9JvAZ, b.ar.abm());
+                           this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, b.ar.abm());
                        else
-                           this.A8vZiZ.hEjtvZ(this.E9JvAZ, b.ar.abn());
+                           this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, b.ar.abn());
                    }
-                   this.A8vZiZ.__na6d1418037554e03621158fd();
-                   this.A8vZiZ.D9k1V();
-                   this.A8vZiZ.hEjtvZ(this.gf, "");
-                   this.A8vZiZ.hEjtvZ(this.E9JvAZ, "");
+                   this.MetadataFileWriter.__na6d1418037554e03621158fd();
+                   this.MetadataFileWriter.D9k1V();
+                   this.MetadataFileWriter.hEjtvZ(this.gf, "");
+                   this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, "");
 
                }
            }
@@ -336,10 +336,10 @@ namespace Pelvera.SPListX.Exporting
                iw();
            }
            
-           if (this.A8vZiZ != null)
+           if (this.MetadataFileWriter != null)
            {
-               this.A8vZiZ.Close();
-               this.A8vZiZ = null;
+               this.MetadataFileWriter.Close();
+               this.MetadataFileWriter = null;
            }
 
            if (p_listSchema != null)

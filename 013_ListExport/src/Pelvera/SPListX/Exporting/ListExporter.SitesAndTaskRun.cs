@@ -636,7 +636,7 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                if (A8vZiZ != null)
+                if (MetadataFileWriter != null)
                 {
                     // isClosed lets the finally block know that closing failed, so the status
                     // steps still run.
@@ -646,8 +646,8 @@ namespace Pelvera.SPListX.Exporting
                         lYCbiZ = "";
                         li = new List<ListViewInformation>();
                         M4gJ8 = new List<string>();
-                        A8vZiZ.Close();
-                        A8vZiZ = null;
+                        MetadataFileWriter.Close();
+                        MetadataFileWriter = null;
                         jk = null;
                         if (hx != null)
                         {

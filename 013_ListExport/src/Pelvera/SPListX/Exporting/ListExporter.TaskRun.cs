@@ -332,7 +332,7 @@ namespace Pelvera.SPListX.Exporting
 
             try
             {
-                if (A8vZiZ != null)
+                if (MetadataFileWriter != null)
                 {
                     // The flag starts as true and is cleared only after every close step succeeds.
                     // Any exception therefore triggers the iy/XqWYD/ja/jb sequence in finally.
@@ -342,8 +342,8 @@ namespace Pelvera.SPListX.Exporting
                         lYCbiZ = "";
                         en = new List<Pelvera.SPListX.Exporting.Model.ListViewInformation>();
                         M4gJ8 = new List<string>();
-                        A8vZiZ.Close();
-                        A8vZiZ = null;
+                        MetadataFileWriter.Close();
+                        MetadataFileWriter = null;
 
                         gy = null;
                         if (ga != null)
@@ -665,7 +665,7 @@ namespace Pelvera.SPListX.Exporting
 
         /// <summary>
         /// Builds the field map gb for the given view, or for the whole list when ViewId is empty.
-        /// When metadata output is enabled, it then opens the metadata writer A8vZiZ and records
+        /// When metadata output is enabled, it then opens the metadata writer MetadataFileWriter and records
         /// the file in en and M4gJ8.
         /// </summary>
         private void LogMetadata(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 eListManager, System.Guid ViewId)
@@ -750,7 +750,7 @@ namespace Pelvera.SPListX.Exporting
                     {
                         // Any writer left open from an earlier list or view is closed first, so
                         // only one metadata file is open at a time.
-                        if (A8vZiZ != null) { A8vZiZ.Close(); A8vZiZ = null; }
+                        if (MetadataFileWriter != null) { MetadataFileWriter.Close(); MetadataFileWriter = null; }
 
                         try
                         {
@@ -759,13 +759,13 @@ namespace Pelvera.SPListX.Exporting
 
                             switch (fz.Metadata.MetadataFileFormat)
                             {
-                                case MetadataOptions.MetadataFileType.CSV: A8vZiZ = new ab((IMetadataTracker)this); break;
-                                case MetadataOptions.MetadataFileType.MDB: A8vZiZ = new iks19Z((IMetadataTracker)this); break;
+                                case MetadataOptions.MetadataFileType.CSV: MetadataFileWriter = new ab((IMetadataTracker)this); break;
+                                case MetadataOptions.MetadataFileType.MDB: MetadataFileWriter = new iks19Z((IMetadataTracker)this); break;
                                 // The XLSX writer imJFq is used only in the bam mode with search
                                 // buffering off. Every other XLSX case uses Mou8UZ.
                                 case MetadataOptions.MetadataFileType.XLSX: if (ZLQ3L == b.ar.bam() && !fz.SearchRuleSettings.EnableSearchBuffering)
-                                        A8vZiZ = new imJFq((IMetadataTracker)this); else A8vZiZ = new Mou8UZ(this); break;
-                                case MetadataOptions.MetadataFileType.XML: A8vZiZ = new NaK7n((IMetadataTracker)this); break;
+                                        MetadataFileWriter = new imJFq((IMetadataTracker)this); else MetadataFileWriter = new Mou8UZ(this); break;
+                                case MetadataOptions.MetadataFileType.XML: MetadataFileWriter = new NaK7n((IMetadataTracker)this); break;
                             }
                             fileScope.y55asZ = string.Empty;
                             if (!String.IsNullOrEmpty(viewScope.Bmtde))
@@ -800,7 +800,7 @@ namespace Pelvera.SPListX.Exporting
                             // message is stored in gl.
                             if (fz.Metadata.AppendMetadataFile && System.IO.File.Exists(metadataFileNameWithPath))
                             {
-                                A8vZiZ.Open(fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.__n092b58ae8835945738faf618());
+                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, eListManager.BYp5WZ(), System.IO.FileMode.Append, true, fz.__n092b58ae8835945738faf618());
                                 ke(eListManager);
                                 if (fz.Metadata.MetadataFileFormat == MetadataOptions.MetadataFileType.XML)
                                 {
@@ -811,12 +811,12 @@ namespace Pelvera.SPListX.Exporting
                             }
                             else
                             {
-                                A8vZiZ.Open(fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
-                                A8vZiZ.azn = 1;
+                                MetadataFileWriter.Open(fz.Metadata.MetadataFileExportPath, fileScope.y55asZ, eListManager.BYp5WZ(), System.IO.FileMode.CreateNew, true, fz.__n092b58ae8835945738faf618());
+                                MetadataFileWriter.azn = 1;
                                 OpPMz = 1;
                                 ke(eListManager);
                                 string metadataFileTitle = null;
-                                em = A8vZiZ.FileName;
+                                em = MetadataFileWriter.FileName;
                                 if (!string.IsNullOrEmpty(NAS0d))
                                 {
                                     // When the м separator is absent, IndexOf gives -1 and the +1
@@ -829,7 +829,7 @@ namespace Pelvera.SPListX.Exporting
                                         metadataFileTitle = metadataFileTitle.Remove(indexOfExtension);
                                     }
                                 }
-                                oENLoZ(eListManager.__na125081a0ea7a5c88b26f709(), A8vZiZ.FileName, fileScope.y55asZ, ViewId, metadataFileTitle);
+                                oENLoZ(eListManager.__na125081a0ea7a5c88b26f709(), MetadataFileWriter.FileName, fileScope.y55asZ, ViewId, metadataFileTitle);
                                 if (fz.Metadata.ExportFieldDefinitionXmlFile)
                                 {
                                     d xmlMgr = new d(br3p0Z.Vhpkg, fz.Metadata.MetadataFileExportPath, fileScope.y55asZ);
@@ -838,10 +838,10 @@ namespace Pelvera.SPListX.Exporting
                                 }
 
                             }
-                            lYCbiZ = A8vZiZ.FileName;
+                            lYCbiZ = MetadataFileWriter.FileName;
 
                             listViewInformation.AvailableColumns = availableColumnsList;
-                            listViewInformation.MetadataPath = A8vZiZ.FileName;
+                            listViewInformation.MetadataPath = MetadataFileWriter.FileName;
                             listViewInformation.ViewName = (viewScope.Bmtde == null) ? string.Empty : viewScope.Bmtde;
                             // A view already present in en, matched through viewScope.ug, is not
                             // added a second time.
@@ -849,7 +849,7 @@ namespace Pelvera.SPListX.Exporting
                             {
                                 en.Add(listViewInformation);
                             }
-                            M4gJ8.Add(A8vZiZ.FileName);
+                            M4gJ8.Add(MetadataFileWriter.FileName);
                             ez++;
                             // gl is reset to ds once a metadata file has been set up.
                             gl = ds;
