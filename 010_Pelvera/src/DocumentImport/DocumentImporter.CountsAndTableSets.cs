@@ -569,7 +569,7 @@ namespace DocumentImport
 			dm = string.Empty;
 			dn = string.Empty;
 			dp = "";
-			LzuhVZ = "";
+			MetadataValidationMessage = "";
 			dq = "";
 			dr = "";
 			ds = "";

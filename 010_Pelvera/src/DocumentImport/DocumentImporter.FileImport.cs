@@ -34,7 +34,7 @@ namespace DocumentImport
             {
                 // Both null and empty text count as missing. Any exception also counts as missing,
                 // so a lookup failure makes the field required.
-                if ((DocKITListItem != null) && (DocKITListItem.TqrxlZ()[FieldName] != null) && (!String.IsNullOrEmpty(DocKITListItem.TqrxlZ()[FieldName].ToString())))
+                if ((DocKITListItem != null) && (DocKITListItem.GetListItemProperties()[FieldName] != null) && (!String.IsNullOrEmpty(DocKITListItem.GetListItemProperties()[FieldName].ToString())))
                 {
                     IsEmpty = false;
                 }
@@ -58,11 +58,11 @@ namespace DocumentImport
                 {
                     DocKITListItem = this.OpenSourceStream(SourceFileData);
                 }
-                // LzuhVZ must not be null: the != String.Empty test lets null through, and
+                // MetadataValidationMessage must not be null: the != String.Empty test lets null through, and
                 // EndsWith then throws into the outer catch.
-                if ((this.LzuhVZ != String.Empty) && (!this.LzuhVZ.EndsWith(ResourceStrings.ϋ())))
+                if ((this.MetadataValidationMessage != String.Empty) && (!this.MetadataValidationMessage.EndsWith(ResourceStrings.ϋ())))
                 {
-                    this.LzuhVZ += ResourceStrings.bxn();
+                    this.MetadataValidationMessage += ResourceStrings.bxn();
                 }
                 // With gr present, a field is checked only when it is listed in gr.ro. Without gr,
                 // every enabled field is checked.
@@ -80,15 +80,15 @@ namespace DocumentImport
                                     && (this.IsMetadataMissing(DocKITListItem, lookupSynColumnMap.Name)))
                                 {
                                     this.cq = true;
-                                    if ((this.LzuhVZ != String.Empty) && (!this.LzuhVZ.EndsWith(ResourceStrings.ϋ())))
+                                    if ((this.MetadataValidationMessage != String.Empty) && (!this.MetadataValidationMessage.EndsWith(ResourceStrings.ϋ())))
                                     {
-                                        this.LzuhVZ += ResourceStrings.ϋ();
+                                        this.MetadataValidationMessage += ResourceStrings.ϋ();
                                     }
                                     // Each missing field adds its title wrapped between the θ and
                                     // cpt strings. For two missing fields the text becomes θA cpt
                                     // ϋ θB cpt.
-                                    this.LzuhVZ = this.LzuhVZ + ResourceStrings.θ() + lookupSynColumnMap.Title + ResourceStrings.cpt();
-                                    this.ubryP = (this.LzuhVZ != String.Empty);
+                                    this.MetadataValidationMessage = this.MetadataValidationMessage + ResourceStrings.θ() + lookupSynColumnMap.Title + ResourceStrings.cpt();
+                                    this.ubryP = (this.MetadataValidationMessage != String.Empty);
                                 }
                             }
                         }
@@ -99,12 +99,12 @@ namespace DocumentImport
                                 if ((lookupSynColumnMap != null) && (lookupSynColumnMap.IsVisible == true) && (this.gr.ro.Contains(lookupSynColumnMap.Name)) && (lookupSynColumnMap.ParentName == String.Empty) && (!ColumnRegistry.iQouu.ContainsValue(lookupSynColumnMap)) && (this.IsMetadataMissing(DocKITListItem, lookupSynColumnMap.Name)))
                                 {
                                     this.cq = true;
-                                    if ((this.LzuhVZ != String.Empty) && (!this.LzuhVZ.EndsWith(ResourceStrings.ϋ())))
+                                    if ((this.MetadataValidationMessage != String.Empty) && (!this.MetadataValidationMessage.EndsWith(ResourceStrings.ϋ())))
                                     {
-                                        this.LzuhVZ += ResourceStrings.ϋ();
+                                        this.MetadataValidationMessage += ResourceStrings.ϋ();
                                     }
-                                    this.LzuhVZ = this.LzuhVZ + ResourceStrings.θ() + lookupSynColumnMap.Title + ResourceStrings.cpt();
-                                    this.ubryP = (this.LzuhVZ != String.Empty);
+                                    this.MetadataValidationMessage = this.MetadataValidationMessage + ResourceStrings.θ() + lookupSynColumnMap.Title + ResourceStrings.cpt();
+                                    this.ubryP = (this.MetadataValidationMessage != String.Empty);
                                 }
                             }
                         }
@@ -126,12 +126,12 @@ namespace DocumentImport
                                     && (this.IsMetadataMissing(DocKITListItem, lookupSynColumnMap.Name)))
                                 {
                                     this.cq = true;
-                                    if ((this.LzuhVZ != String.Empty) && (!this.LzuhVZ.EndsWith(ResourceStrings.ϋ())))
+                                    if ((this.MetadataValidationMessage != String.Empty) && (!this.MetadataValidationMessage.EndsWith(ResourceStrings.ϋ())))
                                     {
-                                        this.LzuhVZ += ResourceStrings.ϋ();
+                                        this.MetadataValidationMessage += ResourceStrings.ϋ();
                                     }
-                                    this.LzuhVZ = this.LzuhVZ + ResourceStrings.θ() + lookupSynColumnMap.Title + ResourceStrings.cpt();
-                                    this.ubryP = (this.LzuhVZ != String.Empty);
+                                    this.MetadataValidationMessage = this.MetadataValidationMessage + ResourceStrings.θ() + lookupSynColumnMap.Title + ResourceStrings.cpt();
+                                    this.ubryP = (this.MetadataValidationMessage != String.Empty);
                                 }
                             }
                         }
@@ -142,12 +142,12 @@ namespace DocumentImport
                                 if ((lookupSynColumnMap != null) && (lookupSynColumnMap.IsVisible == true) && (lookupSynColumnMap.IsEnabled) && (lookupSynColumnMap.ParentName == String.Empty) && (!ColumnRegistry.iQouu.ContainsValue(lookupSynColumnMap)) && (this.IsMetadataMissing(DocKITListItem, lookupSynColumnMap.Name)))
                                 {
                                     this.cq = true;
-                                    if ((this.LzuhVZ != String.Empty) && (!this.LzuhVZ.EndsWith(ResourceStrings.ϋ())))
+                                    if ((this.MetadataValidationMessage != String.Empty) && (!this.MetadataValidationMessage.EndsWith(ResourceStrings.ϋ())))
                                     {
-                                        this.LzuhVZ += ResourceStrings.ϋ();
+                                        this.MetadataValidationMessage += ResourceStrings.ϋ();
                                     }
-                                    this.LzuhVZ = this.LzuhVZ + ResourceStrings.θ() + lookupSynColumnMap.Title + ResourceStrings.cpt();
-                                    this.ubryP = (this.LzuhVZ != String.Empty);
+                                    this.MetadataValidationMessage = this.MetadataValidationMessage + ResourceStrings.θ() + lookupSynColumnMap.Title + ResourceStrings.cpt();
+                                    this.ubryP = (this.MetadataValidationMessage != String.Empty);
                                 }
                             }
                         }
@@ -240,7 +240,7 @@ namespace DocumentImport
 
                 this.ApplyImportMappings(SourceFileData, DestinationFolder);
 
-                // This must run after ApplyImportMappings, because it reads LzuhVZ, cq and ubryP,
+                // This must run after ApplyImportMappings, because it reads MetadataValidationMessage, cq and ubryP,
                 // and the cq and ubryP values it sets are used by the checks that follow.
                 this.ValidateRequiredMetadata(SourceFileData);
 
@@ -314,11 +314,11 @@ namespace DocumentImport
                         {
                             if ((!cp) || (cq) || (cr))
                             {
-                                this.LzuhVZ = CombinePath(ResourceStrings.cro(), LzuhVZ);
+                                this.MetadataValidationMessage = CombinePath(ResourceStrings.cro(), MetadataValidationMessage);
                             }
                             else
                             {
-                                this.LzuhVZ = CombinePath(ResourceStrings.crp(), LzuhVZ);
+                                this.MetadataValidationMessage = CombinePath(ResourceStrings.crp(), MetadataValidationMessage);
                             }
                         }
                     }
@@ -376,8 +376,8 @@ namespace DocumentImport
                             this.gn = true;
                             this.UpsertSummaryRow();
                         }
-                        this.WriteRowToCsv(this.dt, this.LzuhVZ);
-                        this.xmw2z = CombinePath(xmw2z, ResourceStrings.cnd() + this.LzuhVZ);
+                        this.WriteRowToCsv(this.dt, this.MetadataValidationMessage);
+                        this.xmw2z = CombinePath(xmw2z, ResourceStrings.cnd() + this.MetadataValidationMessage);
                     }
                     if ((this.cv == true) && (this.xmw2z != String.Empty) && (!this.xmw2z.EndsWith(ResourceStrings.ϋ())))
                     {
@@ -1001,8 +1001,8 @@ namespace DocumentImport
                             }
                             // Unlike the similar block in ProcessFile, this appends the text
                             // directly and writes the CSV row after the message has been built.
-                            this.xmw2z += ResourceStrings.cnd() + this.LzuhVZ;
-                            this.WriteRowToCsv(this.dt, this.LzuhVZ);
+                            this.xmw2z += ResourceStrings.cnd() + this.MetadataValidationMessage;
+                            this.WriteRowToCsv(this.dt, this.MetadataValidationMessage);
                         }
 
                         if ((this.cv == true) && (this.xmw2z != String.Empty) && (!this.xmw2z.EndsWith(ResourceStrings.ϋ())))
@@ -1091,11 +1091,11 @@ namespace DocumentImport
                     SourceFileData.ResetStatus();
                     if (!Status)
                     {
-                        // On failure, the current xmw2z is folded into LzuhVZ before the finally
+                        // On failure, the current xmw2z is folded into MetadataValidationMessage before the finally
                         // restores xmw2z. ubryP is set so the combined text reaches the CSV
                         // report.
-                        this.LzuhVZ = CombinePath(LzuhVZ, xmw2z);
-                        this.ubryP = this.ubryP || (this.LzuhVZ != string.Empty);
+                        this.MetadataValidationMessage = CombinePath(MetadataValidationMessage, xmw2z);
+                        this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
 
                         // cn holds the result of the earlier preparation step in
                         // UpdateApprovalStatus. The rollback is attempted only when that step

@@ -414,8 +414,8 @@ namespace DocumentImport {
                             gn = true;
                             UpsertSummaryRow();
                         }
-                        WriteRowToCsv(dt, LzuhVZ);
-                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cnd(), LzuhVZ));
+                        WriteRowToCsv(dt, MetadataValidationMessage);
+                        xmw2z = CombinePath(xmw2z, string.Concat(Resources.ResourceStrings.cnd(), MetadataValidationMessage));
                     }
                     if (cw)
                     {

@@ -386,7 +386,7 @@ namespace a
 
         /// <summary>
         /// Works out the discussion last updated date for a folder into hg, and into hf for the
-        /// ColumnValue option. Messages accumulate in LzuhVZ and failures set ubryP.
+        /// ColumnValue option. Messages accumulate in MetadataValidationMessage and failures set ubryP.
         /// </summary>
         private void SetDiscussionLastUpdatedDate(Pelvera.SharePoint.Remoting.SPFolder folder)
         {
@@ -538,17 +538,17 @@ namespace a
                         }
                     }
 
-                    // LzuhVZ only grows across calls and is never reset in this method.
+                    // MetadataValidationMessage only grows across calls and is never reset in this method.
                     if (!String.IsNullOrEmpty(message))
                     {
-                        LzuhVZ += message;
+                        MetadataValidationMessage += message;
 
                         if (!alternateApplied)
                         {
                             // ubryP is sticky: once true it stays true. It is set only when no
-                            // alternate was applied, and then only if LzuhVZ holds any text,
+                            // alternate was applied, and then only if MetadataValidationMessage holds any text,
                             // including text from earlier calls.
-                            ubryP = ubryP || (LzuhVZ != System.String.Empty);
+                            ubryP = ubryP || (MetadataValidationMessage != System.String.Empty);
                         }
                     }
                 }
@@ -557,8 +557,8 @@ namespace a
             {
                 // A failed date check is appended and always marks ubryP, because the check
                 // message is non-empty.
-                LzuhVZ += dateCheckMessage;
-                ubryP = ubryP || LzuhVZ != System.String.Empty;
+                MetadataValidationMessage += dateCheckMessage;
+                ubryP = ubryP || MetadataValidationMessage != System.String.Empty;
             }
         }
 
@@ -686,19 +686,19 @@ namespace a
 
                     if (!String.IsNullOrEmpty(message))
                     {
-                        LzuhVZ += message;
+                        MetadataValidationMessage += message;
 
                         if (!alternateApplied)
                         {
-                            ubryP = ubryP || LzuhVZ != System.String.Empty;
+                            ubryP = ubryP || MetadataValidationMessage != System.String.Empty;
                         }
                     }
                 }
             }
             else
             {
-                LzuhVZ += dateCheckMessage;
-                ubryP = ubryP || LzuhVZ != System.String.Empty;
+                MetadataValidationMessage += dateCheckMessage;
+                ubryP = ubryP || MetadataValidationMessage != System.String.Empty;
             }
         }
         #endregion Export of list item methods

@@ -21,7 +21,7 @@ namespace ListUpdaterEngine
 
     /// <summary>
     /// Applies a bulk update's metadata to document library folders and files. Methods here record
-    /// problems by merging messages into LzuhVZ and raising ubryP, and they report through fields
+    /// problems by merging messages into MetadataValidationMessage and raising ubryP, and they report through fields
     /// (fd, fw, ec, ey, ez) rather than return values.
     /// </summary>
     public class JobExecutor : JobExecutorAllList, IJobExecution
@@ -215,8 +215,8 @@ namespace ListUpdaterEngine
                     // The message is merged into the running folder log even when a fallback
                     // resolved the account, so the note about the substitution still gets
                     // reported.
-                    this.LzuhVZ = this.kp(this.LzuhVZ, errorMessage);
-                    this.ubryP = this.ubryP || (this.LzuhVZ != string.Empty);
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, errorMessage);
+                    this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
                     {
                         FieldDefinition createdByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.έ());
@@ -372,8 +372,8 @@ namespace ListUpdaterEngine
                             }
                         }
                     }
-                    this.LzuhVZ = this.kp(this.LzuhVZ, errorMessage);
-                    this.ubryP = this.ubryP || (this.LzuhVZ != string.Empty);
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, errorMessage);
+                    this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
                     {
                         FieldDefinition modifiedByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.ΰ());
@@ -391,8 +391,8 @@ namespace ListUpdaterEngine
             {
                 // Validation failed, so only the validation text is logged and neither user field
                 // is touched.
-                this.LzuhVZ = this.kp(this.LzuhVZ, validationMessage);
-                this.ubryP = this.ubryP || this.LzuhVZ != string.Empty;
+                this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, validationMessage);
+                this.ubryP = this.ubryP || this.MetadataValidationMessage != string.Empty;
             }
         }
 
@@ -748,8 +748,8 @@ namespace ListUpdaterEngine
                             this.fd = this.fd + u.ajl();
                         }
                     }
-                    this.LzuhVZ = this.kp(this.LzuhVZ, this.fd);
-                    this.ubryP = this.ubryP || (this.LzuhVZ != string.Empty);
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, this.fd);
+                    this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                 }
                 else
                 {
@@ -809,8 +809,8 @@ namespace ListUpdaterEngine
                             this.fd = this.fd + u.ajl();
                         }
                     }
-                    this.LzuhVZ = this.kp(this.LzuhVZ, this.fd);
-                    this.ubryP = this.ubryP || (this.LzuhVZ != string.Empty);
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, this.fd);
+                    this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                 }
             }
             catch (Exception exception)

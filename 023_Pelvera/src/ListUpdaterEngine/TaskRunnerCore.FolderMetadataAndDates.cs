@@ -14,7 +14,7 @@ namespace ListUpdaterEngine
 		/// <summary>
 		/// Applies folder metadata for one item from its matching spreadsheet row: content type,
 		/// row-driven values, created/modified dates, authors, approval status, then any mapped
-		/// columns of two further types. Each step appends its errors to LzuhVZ and raises ubryP,
+		/// columns of two further types. Each step appends its errors to MetadataValidationMessage and raises ubryP,
 		/// so errors from earlier steps are kept rather than replaced.
 		/// </summary>
 		private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
@@ -73,8 +73,8 @@ namespace ListUpdaterEngine
 				{
 					string value = string.Empty;
 					value = PZzPXZ(e, it, out hh);
-					LzuhVZ = lf(LzuhVZ, value);
-					ubryP = (ubryP || LzuhVZ != string.Empty);
+					MetadataValidationMessage = lf(MetadataValidationMessage, value);
+					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
 				if (ZLQ3L == b.y.Ћ())
 				{
@@ -231,7 +231,7 @@ namespace ListUpdaterEngine
 				}
 				// Each of the two passes below runs only when at least one mapped column in hd has
 				// the matching type name; tgfWZ and Y3zlt then append any errors to the same
-				// LzuhVZ.
+				// MetadataValidationMessage.
 				bool flag = false;
 				if (hd != null)
 				{
@@ -248,8 +248,8 @@ namespace ListUpdaterEngine
 				{
 					string value2 = string.Empty;
 					value2 = tgfWZ(e, it, out hh);
-					LzuhVZ = lf(LzuhVZ, value2);
-					ubryP = (ubryP || LzuhVZ != string.Empty);
+					MetadataValidationMessage = lf(MetadataValidationMessage, value2);
+					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
 				bool flag2 = false;
 				if (hd != null)
@@ -267,8 +267,8 @@ namespace ListUpdaterEngine
 				{
 					string value3 = string.Empty;
 					value3 = Y3zlt(e, it, out hh);
-					LzuhVZ = lf(LzuhVZ, value3);
-					ubryP = (ubryP || LzuhVZ != string.Empty);
+					MetadataValidationMessage = lf(MetadataValidationMessage, value3);
+					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
 			}
 			array = null;
@@ -278,9 +278,9 @@ namespace ListUpdaterEngine
 		{
 			// Ends the accumulated error text with a separator before adding required-column
 			// errors.
-			if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(b.y.aay()))
+			if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(b.y.aay()))
 			{
-				LzuhVZ += b.y.agp();
+				MetadataValidationMessage += b.y.agp();
 			}
 			try
 			{
@@ -295,12 +295,12 @@ namespace ListUpdaterEngine
 						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.d6vDpZ()) && value.rtMrnZ() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.d6vDpZ()))
 						{
 							hh = true;
-							if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(b.y.aay()))
+							if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(b.y.aay()))
 							{
-								LzuhVZ += b.y.aay();
+								MetadataValidationMessage += b.y.aay();
 							}
-							LzuhVZ = LzuhVZ + b.y.adk() + value.ytPx1Z() + b.y.agq();
-							ubryP = (ubryP || LzuhVZ != string.Empty);
+							MetadataValidationMessage = MetadataValidationMessage + b.y.adk() + value.ytPx1Z() + b.y.agq();
+							ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 						}
 					}
 				}
@@ -324,7 +324,7 @@ namespace ListUpdaterEngine
 			bool result = true;
 			try
 			{
-				result = (e.TqrxlZ()[h] == null || string.IsNullOrEmpty(e.TqrxlZ()[h].ToString()));
+				result = (e.GetListItemProperties()[h] == null || string.IsNullOrEmpty(e.GetListItemProperties()[h].ToString()));
 			}
 			catch (Exception ex)
 			{
@@ -440,14 +440,14 @@ namespace ListUpdaterEngine
 			{
 				if (!hf || hh || hg)
 				{
-					LzuhVZ = lf(b.y.agj(), LzuhVZ);
+					MetadataValidationMessage = lf(b.y.agj(), MetadataValidationMessage);
 				}
 				else
 				{
-					LzuhVZ = lf(b.y.agk(), LzuhVZ);
+					MetadataValidationMessage = lf(b.y.agk(), MetadataValidationMessage);
 				}
 			}
-			if (ubryP && LzuhVZ != string.Empty)
+			if (ubryP && MetadataValidationMessage != string.Empty)
 			{
 				// gj is set only when row-related errors occur for an item that did match a row.
 				if (!gj && hi)
@@ -458,8 +458,8 @@ namespace ListUpdaterEngine
 				{
 					xmw2z += b.y.aay();
 				}
-				xmw2z = xmw2z + b.y.agl() + LzuhVZ;
-				ne(it, LzuhVZ);
+				xmw2z = xmw2z + b.y.agl() + MetadataValidationMessage;
+				ne(it, MetadataValidationMessage);
 			}
 			if (!hf || yVWHu)
 			{

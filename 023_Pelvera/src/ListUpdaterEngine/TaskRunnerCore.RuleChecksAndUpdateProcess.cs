@@ -238,7 +238,7 @@ namespace ListUpdaterEngine
             im = string.Empty;
             io = string.Empty;
             ip = string.Empty;
-            LzuhVZ = "";
+            MetadataValidationMessage = "";
             iq = "";
             itg8QZ = "";
             RHTEP = "";

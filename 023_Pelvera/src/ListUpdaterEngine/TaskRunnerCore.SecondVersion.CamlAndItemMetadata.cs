@@ -404,7 +404,7 @@ namespace ListUpdaterEngine
 			this.df = false;
 			this.dv = a.y.afd();
 			this.dw = a.y.afd();
-			this.LzuhVZ = "";
+			this.MetadataValidationMessage = "";
 			this.el = "";
 			this.en = null;
 			this.go = new List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
@@ -494,7 +494,7 @@ namespace ListUpdaterEngine
 		/// <summary>
 		/// Applies all metadata to one item in a fixed order: content type, row metadata, created
 		/// and modified dates, created-by and modified-by, approval status, then mapped columns.
-		/// Messages from each step are appended to LzuhVZ, and ubryP latches true once any message
+		/// Messages from each step are appended to MetadataValidationMessage, and ubryP latches true once any message
 		/// exists.
 		/// </summary>
 		private void ApplyItemMetadata(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item, string itemKey)
@@ -548,10 +548,10 @@ namespace ListUpdaterEngine
 				if (this.de && this.en != null)
 				{
 					metadataResult = this.PZzPXZ(item, this.en, out this.dd, false);
-					this.LzuhVZ = this.jv(this.LzuhVZ, metadataResult);
+					this.MetadataValidationMessage = this.jv(this.MetadataValidationMessage, metadataResult);
 					// ubryP is OR-ed rather than assigned, so an earlier message is never cleared
 					// by a later step that adds nothing.
-					this.ubryP = (this.ubryP || this.LzuhVZ != string.Empty);
+					this.ubryP = (this.ubryP || this.MetadataValidationMessage != string.Empty);
 				}
 				if (this.ZLQ3L == a.y.ώ())
 				{
@@ -730,8 +730,8 @@ namespace ListUpdaterEngine
 				if (hasFirstTypeColumn)
 				{
 					mappedColumnsResult = this.B0GnYZ(item, this.en, out this.dd, false);
-					this.LzuhVZ = this.jv(this.LzuhVZ, mappedColumnsResult);
-					this.ubryP = (this.ubryP || this.LzuhVZ != string.Empty);
+					this.MetadataValidationMessage = this.jv(this.MetadataValidationMessage, mappedColumnsResult);
+					this.ubryP = (this.ubryP || this.MetadataValidationMessage != string.Empty);
 				}
                 {
 					bool hasSecondTypeColumn = false;
@@ -749,8 +749,8 @@ namespace ListUpdaterEngine
 					if (hasSecondTypeColumn && this.de && this.en != null)
 					{
 						extraColumnsResult = this.ik(item, this.en, out this.dd, false);
-						this.LzuhVZ = this.jv(this.LzuhVZ, extraColumnsResult);
-						this.ubryP = (this.ubryP || this.LzuhVZ != string.Empty);
+						this.MetadataValidationMessage = this.jv(this.MetadataValidationMessage, extraColumnsResult);
+						this.ubryP = (this.ubryP || this.MetadataValidationMessage != string.Empty);
 					}
 				}
 			}
@@ -759,16 +759,16 @@ namespace ListUpdaterEngine
 
 		/// <summary>
 		/// Reports required fields that are still empty on the item, appending one message per
-		/// field to LzuhVZ and setting dd. Fields are skipped when they fail q4CKF, when their name
+		/// field to MetadataValidationMessage and setting dd. Fields are skipped when they fail q4CKF, when their name
 		/// is not in gs's set, when rtMrnZ is non-empty, or when they are already mapped in gq.ayi.
 		/// </summary>
 		private void CheckRequiredFields(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
 		{
 			// The existing message is terminated with aag before any required-field messages are
 			// appended after it.
-			if (this.LzuhVZ != string.Empty && !this.LzuhVZ.EndsWith(a.y.ε()))
+			if (this.MetadataValidationMessage != string.Empty && !this.MetadataValidationMessage.EndsWith(a.y.ε()))
 			{
-				this.LzuhVZ += a.y.aag();
+				this.MetadataValidationMessage += a.y.aag();
 			}
 			if (this.gs != null)
 			{
@@ -779,18 +779,18 @@ namespace ListUpdaterEngine
 						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ()) && field.rtMrnZ() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.d6vDpZ()))
 						{
 							this.dd = true;
-							if (this.LzuhVZ != string.Empty && !this.LzuhVZ.EndsWith(a.y.ε()))
+							if (this.MetadataValidationMessage != string.Empty && !this.MetadataValidationMessage.EndsWith(a.y.ε()))
 							{
-								this.LzuhVZ += a.y.ε();
+								this.MetadataValidationMessage += a.y.ε();
 							}
-							this.LzuhVZ = string.Concat(new string[]
+							this.MetadataValidationMessage = string.Concat(new string[]
 							{
-								this.LzuhVZ,
+								this.MetadataValidationMessage,
 								a.y.ys(),
 								field.ytPx1Z(),
 								a.y.alk()
 							});
-							this.ubryP = (this.ubryP || this.LzuhVZ != string.Empty);
+							this.ubryP = (this.ubryP || this.MetadataValidationMessage != string.Empty);
 						}
 					}
 				}
@@ -810,7 +810,7 @@ namespace ListUpdaterEngine
 			bool isEmpty = true;
 			try
 			{
-				isEmpty = (item.TqrxlZ()[(object)fieldName] == null || string.IsNullOrEmpty(item.TqrxlZ()[(object)fieldName].ToString()));
+				isEmpty = (item.GetListItemProperties()[(object)fieldName] == null || string.IsNullOrEmpty(item.GetListItemProperties()[(object)fieldName].ToString()));
 			}
 			catch (Exception ex)
 			{

@@ -78,13 +78,13 @@ namespace ListUpdaterEngine
                 }
                 System.String rowMessage;
                 // Row-driven values are only read when a row was matched. Any message is appended
-                // to LzuhVZ, and a non-empty LzuhVZ marks the item as having warnings.
+                // to MetadataValidationMessage, and a non-empty MetadataValidationMessage marks the item as having warnings.
                 if (((this.de 
                             && (this.en != null)))) {
                     rowMessage = PZzPXZ(e, this.en, out this.dd);
-                    this.LzuhVZ = jv(this.LzuhVZ, rowMessage);
+                    this.MetadataValidationMessage = jv(this.MetadataValidationMessage, rowMessage);
                     this.ubryP = ((this.ubryP 
-                                || (this.LzuhVZ != string.Empty)));
+                                || (this.MetadataValidationMessage != string.Empty)));
                 }
                 if ((ZLQ3L == a.y.ώ()))
                 {
@@ -282,9 +282,9 @@ namespace ListUpdaterEngine
                     {
                         // This is called even when en is null, when no source row matched.
                         firstColumnMessage = tgfWZ(e, this.en, out this.dd);
-                        this.LzuhVZ = jv(this.LzuhVZ, firstColumnMessage);
+                        this.MetadataValidationMessage = jv(this.MetadataValidationMessage, firstColumnMessage);
                         this.ubryP = ((this.ubryP 
-                                    || (this.LzuhVZ != string.Empty)));
+                                    || (this.MetadataValidationMessage != string.Empty)));
                     }
                     System.String secondColumnMessage = "";
                     System.Boolean secondColumnTypeFound = false;
@@ -302,9 +302,9 @@ namespace ListUpdaterEngine
                     if ((secondColumnTypeFound == true))
                     {
                         secondColumnMessage = Y3zlt(e, this.en, out this.dd);
-                        this.LzuhVZ = jv(this.LzuhVZ, secondColumnMessage);
+                        this.MetadataValidationMessage = jv(this.MetadataValidationMessage, secondColumnMessage);
                         this.ubryP = ((this.ubryP 
-                                    || (this.LzuhVZ != string.Empty)));
+                                    || (this.MetadataValidationMessage != string.Empty)));
                     }
                 }
             }
@@ -318,10 +318,10 @@ namespace ListUpdaterEngine
         {
             // Terminates any earlier message before more text is added, so each entry stays
             // separate.
-            if (((this.LzuhVZ != string.Empty) 
-                        && (false == this.LzuhVZ.EndsWith(a.y.ε()))))
+            if (((this.MetadataValidationMessage != string.Empty) 
+                        && (false == this.MetadataValidationMessage.EndsWith(a.y.ε()))))
             {
-                this.LzuhVZ = (this.LzuhVZ + a.y.aag());
+                this.MetadataValidationMessage = (this.MetadataValidationMessage + a.y.aag());
             }
             try
             {
@@ -342,14 +342,14 @@ namespace ListUpdaterEngine
                                         && (this.IsFieldValueEmpty(e, mappedColumn.d6vDpZ()) == true)))
                             {
                                 this.dd = true;
-                                if (((this.LzuhVZ != string.Empty) 
-                                            && (false == this.LzuhVZ.EndsWith(a.y.ε()))))
+                                if (((this.MetadataValidationMessage != string.Empty) 
+                                            && (false == this.MetadataValidationMessage.EndsWith(a.y.ε()))))
                                 {
-                                    this.LzuhVZ = (this.LzuhVZ + a.y.ε());
+                                    this.MetadataValidationMessage = (this.MetadataValidationMessage + a.y.ε());
                                 }
-                                this.LzuhVZ = (this.LzuhVZ + (a.y.ys() + (mappedColumn.ytPx1Z() + a.y.alk())));
+                                this.MetadataValidationMessage = (this.MetadataValidationMessage + (a.y.ys() + (mappedColumn.ytPx1Z() + a.y.alk())));
                                 this.ubryP = ((this.ubryP 
-                                            || (this.LzuhVZ != string.Empty)));
+                                            || (this.MetadataValidationMessage != string.Empty)));
                             }
                         }
                     }
@@ -376,8 +376,8 @@ namespace ListUpdaterEngine
             System.Boolean isEmpty = true;
             try
             {
-                isEmpty = ((((null == e.TqrxlZ()[fieldName]) 
-                            || (System.String.IsNullOrEmpty(e.TqrxlZ()[fieldName].ToString()) == true)) 
+                isEmpty = ((((null == e.GetListItemProperties()[fieldName]) 
+                            || (System.String.IsNullOrEmpty(e.GetListItemProperties()[fieldName].ToString()) == true)) 
                             == true));
             }
             catch (System.Exception ex)
@@ -507,14 +507,14 @@ namespace ListUpdaterEngine
                 if (((this.db == false) 
                             || ((this.dd == true) 
                             || (this.dc == true)))) {
-                    this.LzuhVZ = jv(a.y.alf(), this.LzuhVZ);
+                    this.MetadataValidationMessage = jv(a.y.alf(), this.MetadataValidationMessage);
                 }
                 else {
-                    this.LzuhVZ = jv(a.y.alg(), this.LzuhVZ);
+                    this.MetadataValidationMessage = jv(a.y.alg(), this.MetadataValidationMessage);
                 }
             }
             if (((this.ubryP == true) 
-                        && (this.LzuhVZ != string.Empty)))
+                        && (this.MetadataValidationMessage != string.Empty)))
             {
                 // gh is set once and stays true; it only becomes true for items with a matched
                 // row.
@@ -530,8 +530,8 @@ namespace ListUpdaterEngine
                 {
                     this.xmw2z = (this.xmw2z + a.y.ε());
                 }
-                this.xmw2z = (this.xmw2z + (a.y.alh() + this.LzuhVZ));
-                jc(this.en, this.LzuhVZ);
+                this.xmw2z = (this.xmw2z + (a.y.alh() + this.MetadataValidationMessage));
+                jc(this.en, this.MetadataValidationMessage);
             }
             // yVWHu forces a skip even when the rules allow import.
             if (((this.db == false) 

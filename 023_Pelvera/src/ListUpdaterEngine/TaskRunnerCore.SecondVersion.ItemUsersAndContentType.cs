@@ -733,7 +733,7 @@ namespace ListUpdaterEngine
             this.eg = string.Empty;
             this.ef = a.y.afd();
             Lg3ShZ = string.Empty;
-            this.LzuhVZ = "";
+            this.MetadataValidationMessage = "";
             this.el = "";
             this.en = null;
             this.go = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();

@@ -652,7 +652,7 @@ namespace ListUpdaterEngine
 
 			hy = b.y.acc();
 			hz = b.y.acc();
-			LzuhVZ = "";
+			MetadataValidationMessage = "";
 
 			iq = "";
 			it = null;
@@ -742,7 +742,7 @@ namespace ListUpdaterEngine
 		/// <summary>
 		/// Applies all metadata to one stored file in a fixed order: content type, lookups, dates,
 		/// authors, approval, managed metadata, then dependent lists. Each result is merged into
-		/// LzuhVZ, and ubryP records whether any step reported something.
+		/// MetadataValidationMessage, and ubryP records whether any step reported something.
 		/// </summary>
 		private void mg(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b spFile, string filePath)
 		{
@@ -805,8 +805,8 @@ namespace ListUpdaterEngine
 				if ((hi) && it != null)
 				{
 					lookupResult = PZzPXZ(spFile, it, out hh, false);
-					LzuhVZ = lf(LzuhVZ, lookupResult);
-					ubryP = ubryP || LzuhVZ != string.Empty;
+					MetadataValidationMessage = lf(MetadataValidationMessage, lookupResult);
+					ubryP = ubryP || MetadataValidationMessage != string.Empty;
 				}
 
 				if (ZLQ3L == b.y.Ћ())
@@ -1000,8 +1000,8 @@ namespace ListUpdaterEngine
 				if (bolManagedMetadataValueMappings == true)
 				{
 					managedMetadataResult = B0GnYZ(spFile, it, out hh, false);
-					LzuhVZ = lf(LzuhVZ, managedMetadataResult);
-					ubryP = ubryP || LzuhVZ != string.Empty;
+					MetadataValidationMessage = lf(MetadataValidationMessage, managedMetadataResult);
+					ubryP = ubryP || MetadataValidationMessage != string.Empty;
 				}
 				{
 					bool bolManagedDependentListValueMappings = false;
@@ -1021,8 +1021,8 @@ namespace ListUpdaterEngine
 					if (bolManagedDependentListValueMappings && hi && it != null)
 					{
 						dependentListResult = mo(spFile, it, out hh, false);
-						LzuhVZ = lf(LzuhVZ, dependentListResult);
-						ubryP = ubryP || LzuhVZ != string.Empty;
+						MetadataValidationMessage = lf(MetadataValidationMessage, dependentListResult);
+						ubryP = ubryP || MetadataValidationMessage != string.Empty;
 					}
 				}
 			}

@@ -80,14 +80,14 @@ namespace ListUpdaterEngine
                 Hd6Am(file);
             }
 
-            // PZzPXZ runs only when a source row was matched. Its result replaces LzuhVZ instead
+            // PZzPXZ runs only when a source row was matched. Its result replaces MetadataValidationMessage instead
             // of appending to it, so messages gathered earlier are lost here.
             if (eb && fe != null)
             {
-                LzuhVZ = PZzPXZ(file, fe, out ea);
+                MetadataValidationMessage = PZzPXZ(file, fe, out ea);
                 // ubryP only ever goes from false to true in this method, so a later empty result
                 // cannot clear an earlier warning.
-                ubryP = ubryP || LzuhVZ != string.Empty;
+                ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
 
             if (ZLQ3L == u.º())
@@ -234,8 +234,8 @@ namespace ListUpdaterEngine
                 {
                     sourceRow = rows[0];
                 }
-                LzuhVZ += B0GnYZ(file, sourceRow, out ea);
-                ubryP = ubryP || LzuhVZ != string.Empty;
+                MetadataValidationMessage += B0GnYZ(file, sourceRow, out ea);
+                ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
 
             bool hasLookupColumns = false;
@@ -254,9 +254,9 @@ namespace ListUpdaterEngine
             if (hasLookupColumns)
             {
                 // Unlike the list-item overload, this call runs even when fe is null. Its result
-                // is merged into LzuhVZ, keeping messages from the earlier steps.
-                LzuhVZ = kp(LzuhVZ, jm(file, fe, out ea));
-                ubryP = ubryP || LzuhVZ != string.Empty;
+                // is merged into MetadataValidationMessage, keeping messages from the earlier steps.
+                MetadataValidationMessage = kp(MetadataValidationMessage, jm(file, fe, out ea));
+                ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
         }
 
@@ -317,13 +317,13 @@ namespace ListUpdaterEngine
                 Hd6Am(item, false);
             }
 
-            // kp merges the new text into LzuhVZ, so results from every step accumulate. Example:
+            // kp merges the new text into MetadataValidationMessage, so results from every step accumulate. Example:
             // the row step and the lookup step can both contribute to the same item's message.
             if (eb && fe != null)
             {
                 rowResult = PZzPXZ(item, fe, out ea, false);
-                LzuhVZ = kp(LzuhVZ, rowResult);
-                ubryP = ubryP || LzuhVZ != string.Empty;
+                MetadataValidationMessage = kp(MetadataValidationMessage, rowResult);
+                ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
 
             if (ZLQ3L == u.º())
@@ -451,8 +451,8 @@ namespace ListUpdaterEngine
             {
                 // fe may be null when no row matched. B0GnYZ receives it as it is.
                 mappedResult = B0GnYZ(item, fe, out ea, false);
-                LzuhVZ = kp(LzuhVZ, mappedResult);
-                ubryP = ubryP || LzuhVZ != string.Empty;
+                MetadataValidationMessage = kp(MetadataValidationMessage, mappedResult);
+                ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
 
             bool hasLookupColumns = false;
@@ -472,8 +472,8 @@ namespace ListUpdaterEngine
             if (hasLookupColumns && eb && fe != null)
             {
                 lookupResult = jm(item, fe, out ea, false);
-                LzuhVZ = kp(LzuhVZ, lookupResult);
-                ubryP = ubryP || LzuhVZ != string.Empty;
+                MetadataValidationMessage = kp(MetadataValidationMessage, lookupResult);
+                ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
         }
 
@@ -486,9 +486,9 @@ namespace ListUpdaterEngine
         {
             // This makes sure the existing text ends with the separator before more text is added.
             // That way every field message starts on its own entry.
-            if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(u.acn()))
+            if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(u.acn()))
             {
-                LzuhVZ += u.aco();
+                MetadataValidationMessage += u.aco();
             }
 
             // When fw is null there is no field set to check, so nothing is reported. The
@@ -513,14 +513,14 @@ namespace ListUpdaterEngine
                         IsFieldValueEmpty(item, field.d6vDpZ()))
                     {
                         ea = true;
-                        if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(u.acn()))
+                        if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(u.acn()))
                         {
-                            LzuhVZ += u.acn();
+                            MetadataValidationMessage += u.acn();
                         }
                         // Example: with "A" already recorded and a field titled "Title", the
                         // result is "A", a separator, then the zh/amt text wrapped around "Title".
-                        LzuhVZ = string.Concat(LzuhVZ, u.zh(), field.ytPx1Z(), u.amt());
-                        ubryP = ubryP || LzuhVZ != string.Empty;
+                        MetadataValidationMessage = string.Concat(MetadataValidationMessage, u.zh(), field.ytPx1Z(), u.amt());
+                        ubryP = ubryP || MetadataValidationMessage != string.Empty;
                     }
                 }
             }
@@ -541,7 +541,7 @@ namespace ListUpdaterEngine
             bool isEmpty = true;
             try
             {
-                isEmpty = item.TqrxlZ()[fieldName] == null || string.IsNullOrEmpty(item.TqrxlZ()[fieldName].ToString());
+                isEmpty = item.GetListItemProperties()[fieldName] == null || string.IsNullOrEmpty(item.GetListItemProperties()[fieldName].ToString());
             }
             catch (Exception ex)
             {
@@ -662,11 +662,11 @@ namespace ListUpdaterEngine
             {
                 if (!dy || ea || dz)
                 {
-                    LzuhVZ = kp(u.adq(), LzuhVZ);
+                    MetadataValidationMessage = kp(u.adq(), MetadataValidationMessage);
                 }
                 else
                 {
-                    LzuhVZ = kp(u.adr(), LzuhVZ);
+                    MetadataValidationMessage = kp(u.adr(), MetadataValidationMessage);
                 }
             }
 
@@ -721,8 +721,8 @@ namespace ListUpdaterEngine
                         ft = true;
                         lw();
                     }
-                    lq(fe, LzuhVZ);
-                    xmw2z = kp(xmw2z, string.Concat(u.adz(), LzuhVZ));
+                    lq(fe, MetadataValidationMessage);
+                    xmw2z = kp(xmw2z, string.Concat(u.adz(), MetadataValidationMessage));
                 }
                 if (ec)
                 {
@@ -852,11 +852,11 @@ namespace ListUpdaterEngine
             {
                 if (!dy || ea || dz)
                 {
-                    LzuhVZ = kp(u.adq(), LzuhVZ);
+                    MetadataValidationMessage = kp(u.adq(), MetadataValidationMessage);
                 }
                 else
                 {
-                    LzuhVZ = kp(u.adr(), LzuhVZ);
+                    MetadataValidationMessage = kp(u.adr(), MetadataValidationMessage);
                 }
             }
 
@@ -904,8 +904,8 @@ namespace ListUpdaterEngine
                         ft = true;
                         lw();
                     }
-                    lq(fe, LzuhVZ);
-                    xmw2z = kp(xmw2z, string.Concat(u.adz(), LzuhVZ));
+                    lq(fe, MetadataValidationMessage);
+                    xmw2z = kp(xmw2z, string.Concat(u.adz(), MetadataValidationMessage));
                 }
                 if (ec)
                 {

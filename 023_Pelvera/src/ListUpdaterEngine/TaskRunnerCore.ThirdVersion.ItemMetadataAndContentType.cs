@@ -199,8 +199,8 @@ namespace ListUpdaterEngine {
                             this.ft = true;
                             this.lw();
                         }
-                        this.lq(this.fe, this.LzuhVZ);
-                        this.xmw2z = this.kp(this.xmw2z, (u.adz() + this.LzuhVZ));
+                        this.lq(this.fe, this.MetadataValidationMessage);
+                        this.xmw2z = this.kp(this.xmw2z, (u.adz() + this.MetadataValidationMessage));
                     }
                     if ((this.ec == true))
                     {

@@ -408,7 +408,7 @@ namespace ListUpdaterEngine
         
         /// <summary>
         /// Works out the file created date (YU5yFZ) and modified date (ei) from the configured
-        /// options. Problems go into LzuhVZ through kp, and ubryP is set when any error text has
+        /// options. Problems go into MetadataValidationMessage through kp, and ubryP is set when any error text has
         /// built up.
         /// </summary>
         private void jp(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a sourceFile)
@@ -492,10 +492,10 @@ namespace ListUpdaterEngine
                                     YU5yFZ = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
-                                    // LzuhVZ and ubryP. Errors from the other branches are handled
+                                    // MetadataValidationMessage and ubryP. Errors from the other branches are handled
                                     // only by the alternate-date fallback.
-                                    LzuhVZ = kp(LzuhVZ, createdDateError);
-                                    ubryP = ubryP || (LzuhVZ != string.Empty);
+                                    MetadataValidationMessage = kp(MetadataValidationMessage, createdDateError);
+                                    ubryP = ubryP || (MetadataValidationMessage != string.Empty);
                                 }
                             }
                             break;
@@ -611,8 +611,8 @@ namespace ListUpdaterEngine
                                     modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(modifiedDateValue);
                                     ei = DateTime.MinValue;
                                     
-                                    LzuhVZ = kp(LzuhVZ, modifiedDateError);
-                                    ubryP = ubryP || (LzuhVZ != string.Empty);
+                                    MetadataValidationMessage = kp(MetadataValidationMessage, modifiedDateError);
+                                    ubryP = ubryP || (MetadataValidationMessage != string.Empty);
                                 }
                             }
                             break;
@@ -671,15 +671,15 @@ namespace ListUpdaterEngine
             else
             {
                 // Reached only when validation fails. alternateDateApplied is still false at this
-                // point, so ubryP is combined with whether LzuhVZ now holds any text.
-                LzuhVZ = kp(LzuhVZ, validationError);
+                // point, so ubryP is combined with whether MetadataValidationMessage now holds any text.
+                MetadataValidationMessage = kp(MetadataValidationMessage, validationError);
                 
                 if(alternateDateApplied)
                 {
                     ubryP = false;
                     return;
                 }
-                ubryP = ubryP || (LzuhVZ != string.Empty);
+                ubryP = ubryP || (MetadataValidationMessage != string.Empty);
             }
         }
     }

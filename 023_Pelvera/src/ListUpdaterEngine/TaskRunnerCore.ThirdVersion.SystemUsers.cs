@@ -302,10 +302,10 @@ namespace ListUpdaterEngine {
                 }
             }
             else {
-                // A failed pre-check is appended to the running log in LzuhVZ through kp. ubryP is
+                // A failed pre-check is appended to the running log in MetadataValidationMessage through kp. ubryP is
                 // set once that log is non-empty, and stays set.
-                this.LzuhVZ = this.kp(this.LzuhVZ, preCheckMessage);
-                this.ubryP = (this.ubryP || (this.LzuhVZ != string.Empty));
+                this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, preCheckMessage);
+                this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                 // With the TakeAction fail-safe, dz is also set. What dz triggers is handled
                 // elsewhere.
                 if ((this.fl.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
@@ -476,8 +476,8 @@ namespace ListUpdaterEngine {
                     }
                     // The error, or the note about the alternate user, is added to the running
                     // log. ubryP then records that the log holds something.
-                    this.LzuhVZ = this.kp(this.LzuhVZ, createdByError);
-                    this.ubryP = (this.ubryP || (this.LzuhVZ != string.Empty));
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, createdByError);
+                    this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                     // The field is written only when the check on e passes. Otherwise the user is
                     // resolved and logged but never stored.
                     if (e.KsvQaZ().__n3bb7b983834f2523ff7a01f9()) {
@@ -649,8 +649,8 @@ namespace ListUpdaterEngine {
                     }
                     // Every modified-by outcome is logged: an error, the alternate note, or
                     // nothing.
-                    this.LzuhVZ = this.kp(this.LzuhVZ, modifiedByError);
-                    this.ubryP = (this.ubryP || (this.LzuhVZ != string.Empty));
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, modifiedByError);
+                    this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                     if (e.KsvQaZ().__n3bb7b983834f2523ff7a01f9()) {
                         __n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 modifiedByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.ΰ());
                         // The condition reduces to modifiedByUserId > 0. Any positive ID is
@@ -667,8 +667,8 @@ namespace ListUpdaterEngine {
             else {
                 // A failed pre-check skips both users. Only its message is logged, and with
                 // TakeAction, dz is set.
-                this.LzuhVZ = this.kp(this.LzuhVZ, preCheckMessage);
-                this.ubryP = (this.ubryP || (this.LzuhVZ != string.Empty));
+                this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, preCheckMessage);
+                this.ubryP = (this.ubryP || (this.MetadataValidationMessage != string.Empty));
                 if ((this.fl.Metadata.SystemUserFailSafeOptions == SystemUserFailSafeOptions.TakeAction)) {
                     this.dz = true;
                 }

@@ -453,7 +453,7 @@ namespace ListUpdaterEngine {
             ed = false;
             er = u.ahc();
             es = u.ahc();
-            LzuhVZ = "";
+            MetadataValidationMessage = "";
             fd = "";
             fe = null;
             // A fresh list per item. The ie methods add each field to it at most once.

@@ -124,8 +124,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 xmw2z = xmw2z + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adj() + LzuhVZ;
-                            gm(gi, LzuhVZ);
+                            xmw2z = xmw2z + s8MOg.p.adj() + MetadataValidationMessage;
+                            gm(gi, MetadataValidationMessage);
                         }
                         if (fa)
                         {
@@ -259,8 +259,8 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
                             {
                                 xmw2z = xmw2z + s8MOg.p.adk();
                             }
-                            xmw2z = xmw2z + s8MOg.p.adj() + LzuhVZ;
-                            gm(gi, LzuhVZ);
+                            xmw2z = xmw2z + s8MOg.p.adj() + MetadataValidationMessage;
+                            gm(gi, MetadataValidationMessage);
                         }
                         if (fa)
                         {
@@ -328,15 +328,15 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement
 
             if (this.ez && this.gi != null)
             {
-                LzuhVZ = PZzPXZ(listItem, this.gi, out ey);
+                MetadataValidationMessage = PZzPXZ(listItem, this.gi, out ey);
                 // ubryP turns on once any metadata summary text exists, and it stays on once set.
-                ubryP = ubryP || LzuhVZ != string.Empty;
+                ubryP = ubryP || MetadataValidationMessage != string.Empty;
             }
 
             // Source-library values are applied after lookup values, so they overwrite any field
             // both sources set.
-            LzuhVZ = hq(LzuhVZ, lc(listItem, ref ey));
-            ubryP = ubryP || LzuhVZ != string.Empty;
+            MetadataValidationMessage = hq(MetadataValidationMessage, lc(listItem, ref ey));
+            ubryP = ubryP || MetadataValidationMessage != string.Empty;
 
             if (rows != null && rows.Length != 0 && !string.IsNullOrEmpty(u0tZSZ))
             {
