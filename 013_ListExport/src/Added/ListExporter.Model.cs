@@ -61,7 +61,7 @@ namespace __n9571a7e38acef1757c493517
     {
         public string __na125081a0ea7a5c88b26f709() { return _file.AbsoluteUrl; }
         public string RpBinZ() { return _file.Name; }
-        public Hashtable TqrxlZ() { return _file.ListItemProperties; }
+        public Hashtable GetListItemProperties() { return _file.ListItemProperties; }
         public DateTime __n0fc594b1c5bd7c30c6eac959() { return _file.TimeCreated; }
         public DateTime __nd0fc033fe0615cbd05cb88c8() { return _file.TimeModified; }
         public string nQbPw() { return _file.Author; }

@@ -720,7 +720,7 @@ namespace ListExport
             try
             {
                 Dictionary<string, string> dictFolderProps = new Dictionary<string, string>();
-                string innerXml = folderProperty.TqrxlZ()[ExportStrings.bpw()].ToString();
+                string innerXml = folderProperty.GetListItemProperties()[ExportStrings.bpw()].ToString();
                 if (innerXml.Contains(ExportStrings.bpx()))
                 {
                     string xmlStr = innerXml.Substring(innerXml.IndexOf(ExportStrings.bpx()));
@@ -779,7 +779,7 @@ namespace ListExport
                             }
                             dictFolderProps.Add(objMetaHeader.ytPx1Z(), xElement.InnerText);
                         }
-                        WriteItemExport(folderProperty.xmaZdZ(), folderProperty.TqrxlZ(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
+                        WriteItemExport(folderProperty.xmaZdZ(), folderProperty.GetListItemProperties(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
                         dictFolderProps.Clear();
                     }
                     if (ExportSettings.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)

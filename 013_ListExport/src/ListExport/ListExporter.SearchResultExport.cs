@@ -297,16 +297,16 @@ namespace ListExport
                             // the checked field, and from the source file otherwise. A matching
                             // field value selects the name stored in the second field instead of
                             // the file name.
-                            if (fileVersion != null && fileVersion.zer9I().TqrxlZ()[StringTable.ReadStringAt5800Len22()] != null)
+                            if (fileVersion != null && fileVersion.zer9I().GetListItemProperties()[StringTable.ReadStringAt5800Len22()] != null)
                             {
-                                if (fileVersion.zer9I().TqrxlZ()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
-                                    extension = System.IO.Path.GetExtension(fileVersion.zer9I().TqrxlZ()[StringTable.ReadText070()].ToString());
+                                if (fileVersion.zer9I().GetListItemProperties()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
+                                    extension = System.IO.Path.GetExtension(fileVersion.zer9I().GetListItemProperties()[StringTable.ReadText070()].ToString());
                                 else
                                     extension = System.IO.Path.GetExtension(fileVersion.zer9I().RpBinZ());
                             }
 
-                            else if (sourceFileInstance.TqrxlZ()[StringTable.ReadStringAt5800Len22()] != null && sourceFileInstance.TqrxlZ()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
-                                extension = System.IO.Path.GetExtension(sourceFileInstance.TqrxlZ()[StringTable.ReadText070()].ToString());
+                            else if (sourceFileInstance.GetListItemProperties()[StringTable.ReadStringAt5800Len22()] != null && sourceFileInstance.GetListItemProperties()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
+                                extension = System.IO.Path.GetExtension(sourceFileInstance.GetListItemProperties()[StringTable.ReadText070()].ToString());
                             else
                                 extension = System.IO.Path.GetExtension(sourceFileInstance.RpBinZ());
 

@@ -1057,7 +1057,7 @@ namespace ListUpdaterEngine
                             // because Trim is called on it.
                             if (string.IsNullOrEmpty(gy.Trim()) == false)
                             {
-                                jp = (_exportFile.TqrxlZ() != null) ? _exportFile.TqrxlZ()[gy].ToString() : string.Empty;                                
+                                jp = (_exportFile.GetListItemProperties() != null) ? _exportFile.GetListItemProperties()[gy].ToString() : string.Empty;                                
                             }
                             if(string.IsNullOrEmpty(jp))
                             {
@@ -1071,7 +1071,7 @@ namespace ListUpdaterEngine
                         jo = _exportFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(); 
                         if (string.IsNullOrEmpty(gy.Trim()) == false)
                         {
-                            jp = (_exportFolder.TqrxlZ() != null) ? _exportFolder.TqrxlZ()[gy].ToString() : string.Empty;
+                            jp = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[gy].ToString() : string.Empty;
                         }
                         if (string.IsNullOrEmpty(jp))
                         {

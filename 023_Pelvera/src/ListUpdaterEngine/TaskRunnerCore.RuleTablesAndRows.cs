@@ -759,7 +759,7 @@ namespace ListUpdaterEngine
                                     // Unparseable or empty dates are stored as DateTime.MinValue,
                                     // not DBNull. A filter comparing dates therefore still sees a
                                     // value.
-                                    if (DateTime.TryParse(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
+                                    if (DateTime.TryParse(sqlColumn.GetListItemProperties()[code.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                     {
                                         qFzLeZ[code.d6vDpZ() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
                                     }
@@ -770,11 +770,11 @@ namespace ListUpdaterEngine
                                 else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
                                 {
                                     #region
-                                    if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(sqlColumn.GetListItemProperties()[code.d6vDpZ()].ToString()))
                                     {
                                         // double.Parse uses the current culture. Text that is not
                                         // numeric throws, and the rest of the row is skipped.
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString());
+                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.d6vDpZ()].ToString());
                                     }
                                     else
                                         qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0;
@@ -783,11 +783,11 @@ namespace ListUpdaterEngine
                                 else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
                                 {
                                     #region
-                                    if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(sqlColumn.GetListItemProperties()[code.d6vDpZ()].ToString()))
                                     {
                                         // Empty values become 0.0, so an empty field and a real
                                         // zero look the same to the filter.
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString());
+                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(sqlColumn.GetListItemProperties()[code.d6vDpZ()].ToString());
                                     }
                                     else
                                         qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0.0;
@@ -796,11 +796,11 @@ namespace ListUpdaterEngine
                                 else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.adm())
                                 {
                                     #region
-                                    if (!string.IsNullOrEmpty(sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(sqlColumn.GetListItemProperties()[code.d6vDpZ()].ToString()))
                                     {
                                         // Only an exact match with aiv is mapped to arw. Any other
                                         // non-empty text becomes anu, and empty text stays empty.
-                                        if (sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString() == b.y.aiv())
+                                        if (sqlColumn.GetListItemProperties()[code.d6vDpZ()].ToString() == b.y.aiv())
                                             qFzLeZ[code.d6vDpZ() + b.y.ask()] = b.y.arw();
                                         else
                                             qFzLeZ[code.d6vDpZ() + b.y.ask()] = b.y.anu();
@@ -814,7 +814,7 @@ namespace ListUpdaterEngine
                                     #region
                                     // All other types are copied as text. A missing column name in
                                     // the source record throws, and the catch below logs it.
-                                    qFzLeZ[code.d6vDpZ() + b.y.ask()] = sqlColumn.TqrxlZ()[code.d6vDpZ()].ToString();
+                                    qFzLeZ[code.d6vDpZ() + b.y.ask()] = sqlColumn.GetListItemProperties()[code.d6vDpZ()].ToString();
                                     #endregion All
                                 }
                             }
@@ -851,7 +851,7 @@ namespace ListUpdaterEngine
 
                         // If the live row has no field data, the item is logged and none of the
                         // import columns are filled.
-                        if (liveRow.TqrxlZ() != null)
+                        if (liveRow.GetListItemProperties() != null)
                         {
                             #region
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
@@ -861,7 +861,7 @@ namespace ListUpdaterEngine
                                     if (code.__nb0abfb095c5eae6afe17cf63() == b.y.agc())
                                     {
                                         #region
-                                        if (DateTime.TryParse(liveRow.TqrxlZ()[code.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
+                                        if (DateTime.TryParse(liveRow.GetListItemProperties()[code.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal | DateTimeStyles.AdjustToUniversal, out dtVal))
                                         {
                                             qFzLeZ[code.d6vDpZ() + b.y.ask()] = dtVal.AddMinutes(-gr.b3xyB()).ToShortDateString();
                                         }
@@ -872,11 +872,11 @@ namespace ListUpdaterEngine
                                     else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asl())
                                     {
                                         #region
-                                        if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                        if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.d6vDpZ()].ToString()))
                                         {
                                             // Same conversion rule as in kq: parsing in the
                                             // current culture.
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(liveRow.TqrxlZ()[code.d6vDpZ()].ToString());
+                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.d6vDpZ()].ToString());
                                         }
                                         else
                                             qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0;
@@ -885,9 +885,9 @@ namespace ListUpdaterEngine
                                     else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.asm())
                                     {
                                         #region
-                                        if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                        if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.d6vDpZ()].ToString()))
                                         {
-                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(liveRow.TqrxlZ()[code.d6vDpZ()].ToString());
+                                            qFzLeZ[code.d6vDpZ() + b.y.ask()] = double.Parse(liveRow.GetListItemProperties()[code.d6vDpZ()].ToString());
                                         }
                                         else
                                             qFzLeZ[code.d6vDpZ() + b.y.ask()] = 0.0;
@@ -896,9 +896,9 @@ namespace ListUpdaterEngine
                                     else if (code.__nb0abfb095c5eae6afe17cf63() == b.y.adm())
                                     {
                                         #region
-                                        if (!string.IsNullOrEmpty(liveRow.TqrxlZ()[code.d6vDpZ()].ToString()))
+                                        if (!string.IsNullOrEmpty(liveRow.GetListItemProperties()[code.d6vDpZ()].ToString()))
                                         {
-                                            if (liveRow.TqrxlZ()[code.d6vDpZ()].ToString() == b.y.aiv())
+                                            if (liveRow.GetListItemProperties()[code.d6vDpZ()].ToString() == b.y.aiv())
                                                 qFzLeZ[code.d6vDpZ() + b.y.ask()] = b.y.arw();
                                             else
                                                 qFzLeZ[code.d6vDpZ() + b.y.ask()] = b.y.anu();
@@ -910,7 +910,7 @@ namespace ListUpdaterEngine
                                     else
                                     {
                                         #region
-                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = liveRow.TqrxlZ()[code.d6vDpZ()].ToString();
+                                        qFzLeZ[code.d6vDpZ() + b.y.ask()] = liveRow.GetListItemProperties()[code.d6vDpZ()].ToString();
                                         #endregion All
                                     }
                                 }

@@ -41,7 +41,7 @@ namespace ListUpdaterEngine
 
                         // When the item has no values, the row is left as it was and the item name
                         // is logged instead.
-                        if (e.TqrxlZ() != null)
+                        if (e.GetListItemProperties() != null)
                         {
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 f in fq.__nec6e1c77fb34b500939e1aa0())
                             {
@@ -58,7 +58,7 @@ namespace ListUpdaterEngine
                                             // example, 2020-03-01T00:30:00Z with a value of 60
                                             // gives 2020-02-29 23:30, which is stored as the date
                                             // 29 Feb.
-                                            if (DateTime.TryParse(e.TqrxlZ()[f.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
+                                            if (DateTime.TryParse(e.GetListItemProperties()[f.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal,
                                                             out tempDate))
                                             {
                                                 qFzLeZ[f.d6vDpZ() + u.xp()] = (tempDate.AddMinutes(-fq.b3xyB())).ToShortDateString();
@@ -73,11 +73,11 @@ namespace ListUpdaterEngine
                                         }
                                         else if (f.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                         {
-                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
+                                            if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.d6vDpZ()].ToString()))
                                             {
                                                 // The text is parsed as a double in the current
                                                 // culture, so a fractional part is kept.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.TqrxlZ()[f.d6vDpZ()].ToString());
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.GetListItemProperties()[f.d6vDpZ()].ToString());
                                             }
                                             else
                                             {
@@ -88,11 +88,11 @@ namespace ListUpdaterEngine
                                         }
                                         else if (f.__nb0abfb095c5eae6afe17cf63() == u.xr())
                                         {
-                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
+                                            if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.d6vDpZ()].ToString()))
                                             {
                                                 // This is parsed with the current culture, so the
                                                 // decimal separator of the machine applies.
-                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.TqrxlZ()[f.d6vDpZ()].ToString());
+                                                qFzLeZ[f.d6vDpZ() + u.xp()] = double.Parse(e.GetListItemProperties()[f.d6vDpZ()].ToString());
                                             }
                                             else
                                             {
@@ -101,12 +101,12 @@ namespace ListUpdaterEngine
                                         }
                                         else if (f.__nb0abfb095c5eae6afe17cf63() == u.xt())
                                         {
-                                            if (!String.IsNullOrEmpty(e.TqrxlZ()[f.d6vDpZ()].ToString()))
+                                            if (!String.IsNullOrEmpty(e.GetListItemProperties()[f.d6vDpZ()].ToString()))
                                             {
                                                 // The text is compared exactly, case included, with
                                                 // u.vr(). Anything else, except empty, maps to
                                                 // u.xv().
-                                                if (e.TqrxlZ()[f.d6vDpZ()].ToString() == u.vr())
+                                                if (e.GetListItemProperties()[f.d6vDpZ()].ToString() == u.vr())
                                                 {
                                                     qFzLeZ[f.d6vDpZ() + u.xp()] = u.xu();
                                                 }
@@ -125,7 +125,7 @@ namespace ListUpdaterEngine
                                         else
                                         {
                                             // Other field types are copied as their text.
-                                            qFzLeZ[f.d6vDpZ() + u.xp()] = e.TqrxlZ()[f.d6vDpZ()].ToString();
+                                            qFzLeZ[f.d6vDpZ() + u.xp()] = e.GetListItemProperties()[f.d6vDpZ()].ToString();
                                         }
                                     }
                                 }
@@ -784,7 +784,7 @@ namespace ListUpdaterEngine
                             // is caught and logged below.
                             if (!string.IsNullOrEmpty(gb.Trim()))
                             {
-                                hf = sitem.TqrxlZ() != null ? sitem.TqrxlZ()[gb].ToString() : string.Empty;
+                                hf = sitem.GetListItemProperties() != null ? sitem.GetListItemProperties()[gb].ToString() : string.Empty;
                             }
 
                             if (string.IsNullOrEmpty(hf))
@@ -801,7 +801,7 @@ namespace ListUpdaterEngine
 
                         if (!string.IsNullOrEmpty(gb.Trim()))
                         {
-                            hf = ditem.TqrxlZ() != null ? ditem.TqrxlZ()[gb].ToString() : string.Empty;
+                            hf = ditem.GetListItemProperties() != null ? ditem.GetListItemProperties()[gb].ToString() : string.Empty;
                         }
 
                         if (string.IsNullOrEmpty(hf))
@@ -818,7 +818,7 @@ namespace ListUpdaterEngine
 
                         if (!string.IsNullOrEmpty(gb.Trim()))
                         {
-                            hf = oitem.TqrxlZ() != null ? oitem.TqrxlZ()[gb].ToString() : string.Empty;
+                            hf = oitem.GetListItemProperties() != null ? oitem.GetListItemProperties()[gb].ToString() : string.Empty;
                         }
 
                         if (string.IsNullOrEmpty(hf))

@@ -691,7 +691,7 @@ namespace ListUpdaterEngine
                             {
                                 if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
                                 {
-                                    if (DateTime.TryParse(item.TqrxlZ()[field.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
+                                    if (DateTime.TryParse(item.GetListItemProperties()[field.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
                                         // The date is parsed as UTC and moved back by the same
                                         // minute offset as the file dates, then kept as date only.
@@ -708,8 +708,8 @@ namespace ListUpdaterEngine
                                 {
                                     // The value is parsed as double, so a fractional part is
                                     // kept. An empty value stores 0.
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.d6vDpZ()].ToString()))
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.GetListItemProperties()[field.d6vDpZ()].ToString());
                                     else
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
                                 }
@@ -717,18 +717,18 @@ namespace ListUpdaterEngine
                                 {
                                     // double.Parse uses the current culture. An empty value stores
                                     // 0.0.
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.d6vDpZ()].ToString()))
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.GetListItemProperties()[field.d6vDpZ()].ToString());
                                     else
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0.0;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
                                 {
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.d6vDpZ()].ToString()))
                                     {
                                         // Only an exact match with u.vr() maps to u.xu(). Every
                                         // other non-empty value maps to u.xv().
-                                        if (item.TqrxlZ()[field.d6vDpZ()].ToString() == u.vr())
+                                        if (item.GetListItemProperties()[field.d6vDpZ()].ToString() == u.vr())
                                             this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xu();
                                         else
                                             this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xv();
@@ -737,7 +737,7 @@ namespace ListUpdaterEngine
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = "";
                                 }
                                 else
-                                    this.qFzLeZ[field.d6vDpZ() + u.xp()] = item.TqrxlZ()[field.d6vDpZ()].ToString();
+                                    this.qFzLeZ[field.d6vDpZ() + u.xp()] = item.GetListItemProperties()[field.d6vDpZ()].ToString();
                             }
                         }
                     }
@@ -774,7 +774,7 @@ namespace ListUpdaterEngine
                             {
                                 if (field.__nb0abfb095c5eae6afe17cf63() == u.xo())
                                 {
-                                    if (DateTime.TryParse(item.TqrxlZ()[field.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
+                                    if (DateTime.TryParse(item.GetListItemProperties()[field.d6vDpZ()].ToString(), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out dateTime))
                                     {
                                         // Same offset and date-only rule as the other overload.
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = dateTime.AddMinutes(-fq.b3xyB()).ToShortDateString();
@@ -787,23 +787,23 @@ namespace ListUpdaterEngine
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xq())
                                 {
                                     // Same rule: the value is parsed as double.
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.d6vDpZ()].ToString()))
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.GetListItemProperties()[field.d6vDpZ()].ToString());
                                     else
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xr())
                                 {
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
-                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.TqrxlZ()[field.d6vDpZ()].ToString());
+                                    if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.d6vDpZ()].ToString()))
+                                        this.qFzLeZ[field.d6vDpZ() + u.xp()] = double.Parse(item.GetListItemProperties()[field.d6vDpZ()].ToString());
                                     else
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = 0.0;
                                 }
                                 else if (field.__nb0abfb095c5eae6afe17cf63() == u.xt())
                                 {
-                                    if (!string.IsNullOrEmpty(item.TqrxlZ()[field.d6vDpZ()].ToString()))
+                                    if (!string.IsNullOrEmpty(item.GetListItemProperties()[field.d6vDpZ()].ToString()))
                                     {
-                                        if (item.TqrxlZ()[field.d6vDpZ()].ToString() == u.vr())
+                                        if (item.GetListItemProperties()[field.d6vDpZ()].ToString() == u.vr())
                                             this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xu();
                                         else
                                             this.qFzLeZ[field.d6vDpZ() + u.xp()] = u.xv();
@@ -812,7 +812,7 @@ namespace ListUpdaterEngine
                                         this.qFzLeZ[field.d6vDpZ() + u.xp()] = "";
                                 }
                                 else
-                                    this.qFzLeZ[field.d6vDpZ() + u.xp()] = item.TqrxlZ()[field.d6vDpZ()].ToString();
+                                    this.qFzLeZ[field.d6vDpZ() + u.xp()] = item.GetListItemProperties()[field.d6vDpZ()].ToString();
                             }
                         }
                     }

@@ -450,7 +450,7 @@ namespace ListUpdaterEngine
             bool boolVal = true;
             try
             {
-                boolVal = Item.TqrxlZ()[strOtherColName] == null || string.IsNullOrEmpty(Item.TqrxlZ()[strOtherColName].ToString());
+                boolVal = Item.GetListItemProperties()[strOtherColName] == null || string.IsNullOrEmpty(Item.GetListItemProperties()[strOtherColName].ToString());
             }
             catch (Exception ex1)
             {

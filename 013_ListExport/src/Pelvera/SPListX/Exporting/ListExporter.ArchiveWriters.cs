@@ -46,23 +46,23 @@ namespace Pelvera.SPListX.Exporting {
                         // When a version is given, its name fields take priority over those of the
                         // current file. The bg.г() field decides whether the bg.acs() field or the
                         // RpBinZ() path supplies the name.
-                        if (version != null && version.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                        if (version != null && version.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                         {
-                            if (version.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                            if (version.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                             {
                                 // The name is split and joined again only to keep its extension.
                                 // The result is the file-name form of that field, including any
                                 // folder text it contains.
-                                fileNameToUse = Path.GetFileNameWithoutExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString()) + Path.GetExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                fileNameToUse = Path.GetFileNameWithoutExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString()) + Path.GetExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                             }
                             else
                             {
                                 fileNameToUse = System.IO.Path.GetFileName(version.zer9I().RpBinZ());
                             }
                         }
-                        else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                        else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                         {
-                            fileNameToUse = Path.GetFileNameWithoutExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString()) + Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                            fileNameToUse = Path.GetFileNameWithoutExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString()) + Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                         }
                         else
                         {
@@ -78,20 +78,20 @@ namespace Pelvera.SPListX.Exporting {
                             string fileDelimitedName = string.Empty;
                             string extension = string.Empty;
 
-                            if (version != null && version.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                            if (version != null && version.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                             {
-                                if (version.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                                if (version.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                                 {
-                                    extension = Path.GetExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                    extension = Path.GetExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                                 }
                                 else
                                 {
                                     extension = System.IO.Path.GetExtension(version.zer9I().RpBinZ());
                                 }
                             }
-                            else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                            else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                             {
-                                extension = Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                                extension = Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                             }
                             else
                             {
@@ -105,20 +105,20 @@ namespace Pelvera.SPListX.Exporting {
                         {
                             string fileNameToUse = String.Empty;
 
-                            if (version != null && version.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                            if (version != null && version.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                             {
-                                if (version.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                                if (version.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                                 {
-                                    fileNameToUse = Path.GetFileNameWithoutExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString()) + Path.GetExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                    fileNameToUse = Path.GetFileNameWithoutExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString()) + Path.GetExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                                 }
                                 else
                                 {
                                     fileNameToUse = System.IO.Path.GetFileName(version.zer9I().RpBinZ());
                                 }
                             }
-                            else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                            else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                             {
-                                fileNameToUse = Path.GetFileNameWithoutExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString()) + Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                                fileNameToUse = Path.GetFileNameWithoutExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString()) + Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                             }
                             else
                             {
@@ -134,20 +134,20 @@ namespace Pelvera.SPListX.Exporting {
                     {
                         string tagName = ""; string extension = "";
 
-                        if (version != null && version.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                        if (version != null && version.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                         {
-                            if (version.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                            if (version.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                             {
-                                extension = System.IO.Path.GetExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                extension = System.IO.Path.GetExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                             }
                             else
                             {
                                 extension = System.IO.Path.GetExtension(version.zer9I().RpBinZ());
                             }
                         }
-                        else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                        else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                         {
-                            extension = System.IO.Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                            extension = System.IO.Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                         }
                         else
                         {
@@ -255,20 +255,20 @@ namespace Pelvera.SPListX.Exporting {
                         {
                             string extension = String.Empty;
 
-                            if (fileVersion != null && fileVersion.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                            if (fileVersion != null && fileVersion.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                             {
-                                if (fileVersion.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                                if (fileVersion.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                                 {
-                                    extension = Path.GetExtension(fileVersion.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                    extension = Path.GetExtension(fileVersion.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                                 }
                                 else
                                 {
                                     extension = System.IO.Path.GetExtension(fileVersion.zer9I().RpBinZ());
                                 }
                             }
-                            else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                            else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                             {
-                                extension = Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                                extension = Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                             }
                             else
                             {
@@ -393,20 +393,20 @@ namespace Pelvera.SPListX.Exporting {
 
                         string fileNameToUse = String.Empty;
 
-                        if (version != null && version.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                        if (version != null && version.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                         {
-                            if (version.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                            if (version.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                             {
-                                fileNameToUse = Path.GetFileNameWithoutExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString()) + Path.GetExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                fileNameToUse = Path.GetFileNameWithoutExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString()) + Path.GetExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                             }
                             else
                             {
                                 fileNameToUse = System.IO.Path.GetFileName(version.zer9I().RpBinZ());
                             }
                         }
-                        else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                        else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                         {
-                            fileNameToUse = Path.GetFileNameWithoutExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString()) + Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                            fileNameToUse = Path.GetFileNameWithoutExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString()) + Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                         }
                         else
                         {
@@ -425,20 +425,20 @@ namespace Pelvera.SPListX.Exporting {
                             string fileDelimitedName = string.Empty;
                             string extension = string.Empty;
 
-                            if (version != null && version.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                            if (version != null && version.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                             {
-                                if (version.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                                if (version.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                                 {
-                                    extension = Path.GetExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                    extension = Path.GetExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                                 }
                                 else
                                 {
                                     extension = System.IO.Path.GetExtension(version.zer9I().RpBinZ());
                                 }
                             }
-                            else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                            else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                             {
-                                extension = Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                                extension = Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                             }
                             else
                             {
@@ -454,20 +454,20 @@ namespace Pelvera.SPListX.Exporting {
                         }
                         else
                         {
-                            if (version != null && version.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                            if (version != null && version.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                             {
-                                if (version.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                                if (version.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                                 {
-                                    this.entryName = Path.GetFileNameWithoutExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString()) + Path.GetExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                    this.entryName = Path.GetFileNameWithoutExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString()) + Path.GetExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                                 }
                                 else
                                 {
                                     this.entryName = System.IO.Path.GetFileName(version.zer9I().RpBinZ());
                                 }
                             }
-                            else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                            else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                             {
-                                this.entryName = Path.GetFileNameWithoutExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString()) + Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                                this.entryName = Path.GetFileNameWithoutExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString()) + Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                             }
                             else
                             {
@@ -486,20 +486,20 @@ namespace Pelvera.SPListX.Exporting {
                                 string tagName = ""; string extension = "";
                                 extension = "";
 
-                                if (version != null && version.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                                if (version != null && version.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                                 {
-                                    if (version.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                                    if (version.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                                     {
-                                        extension = System.IO.Path.GetExtension(version.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                        extension = System.IO.Path.GetExtension(version.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                                     }
                                     else
                                     {
                                         extension = System.IO.Path.GetExtension(version.zer9I().RpBinZ());
                                     }
                                 }
-                                else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                                else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                                 {
-                                    extension = System.IO.Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                                    extension = System.IO.Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                                 }
                                 else
                                 {
@@ -882,20 +882,20 @@ namespace Pelvera.SPListX.Exporting {
                             bool isFileexists = false;
                             string extension = "";
 
-                            if (fileVersion != null && fileVersion.zer9I().TqrxlZ()[(object)bg.г()] != null)
+                            if (fileVersion != null && fileVersion.zer9I().GetListItemProperties()[(object)bg.г()] != null)
                             {
-                                if (fileVersion.zer9I().TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                                if (fileVersion.zer9I().GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                                 {
-                                    extension = System.IO.Path.GetExtension(fileVersion.zer9I().TqrxlZ()[(object)bg.acs()].ToString());
+                                    extension = System.IO.Path.GetExtension(fileVersion.zer9I().GetListItemProperties()[(object)bg.acs()].ToString());
                                 }
                                 else
                                 {
                                     extension = System.IO.Path.GetExtension(fileVersion.zer9I().RpBinZ());
                                 }
                             }
-                            else if (sourceFileInstance.TqrxlZ()[(object)bg.г()] != null && sourceFileInstance.TqrxlZ()[(object)bg.г()].ToString().Equals(bg.acr()))
+                            else if (sourceFileInstance.GetListItemProperties()[(object)bg.г()] != null && sourceFileInstance.GetListItemProperties()[(object)bg.г()].ToString().Equals(bg.acr()))
                             {
-                                extension = System.IO.Path.GetExtension(sourceFileInstance.TqrxlZ()[(object)bg.acs()].ToString());
+                                extension = System.IO.Path.GetExtension(sourceFileInstance.GetListItemProperties()[(object)bg.acs()].ToString());
                             }
                             else
                             {

@@ -132,7 +132,7 @@ namespace Pelvera.SPListX.Exporting
                                         Yre5a(file, folderPath, parentPath, jobId);
                                     else if (!string.IsNullOrEmpty(hz.Trim()))
                                     {
-                                        folderName = qEIljZ(file.TqrxlZ(), hz.Trim());
+                                        folderName = qEIljZ(file.GetListItemProperties(), hz.Trim());
                                         folderPath += bg.acq() + folderName;
                                         if (!a.l.dt(folderPath))
                                             a.l.lDpGfZ(folderPath);
@@ -323,7 +323,7 @@ namespace Pelvera.SPListX.Exporting
                                                             if (permissionTask != null)
                                                                 jh = permissionTask.Result;
 
-                                                            jf += pl(version.zer9I().xmaZdZ(), version.zer9I().TqrxlZ(),
+                                                            jf += pl(version.zer9I().xmaZdZ(), version.zer9I().GetListItemProperties(),
                                                                     version.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(),
                                                                     versionPath, jobId, false, null);
                                                         }
@@ -430,7 +430,7 @@ namespace Pelvera.SPListX.Exporting
 
                                                     if (!string.IsNullOrEmpty(hz.Trim()))
                                                     {
-                                                        string latestFolderName = qEIljZ(file.TqrxlZ(), hz.Trim());
+                                                        string latestFolderName = qEIljZ(file.GetListItemProperties(), hz.Trim());
                                                         // Uses the same rule as the version loop: the folder
                                                         // is rebuilt from the caller's path so it does not
                                                         // nest.
@@ -473,7 +473,7 @@ namespace Pelvera.SPListX.Exporting
                                                     if (permissionTask != null)
                                                         jh = permissionTask.Result;
 
-                                                jf+= pl(file.xmaZdZ(), file.TqrxlZ(),
+                                                jf+= pl(file.xmaZdZ(), file.GetListItemProperties(),
                                                             file.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(), latestPath, jobId, true, null);
 
                                                       if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
@@ -894,7 +894,7 @@ namespace Pelvera.SPListX.Exporting
                                         jh = permissionTask.Result;
 
 
-                                    jf += pl(item.xmaZdZ(), item.TqrxlZ(),
+                                    jf += pl(item.xmaZdZ(), item.GetListItemProperties(),
                                             item.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(), exportedPath, jobId, true, item);
 
                                     if (MetadataFileWriter != null)

@@ -35,23 +35,23 @@ namespace Pelvera.SPListX.Exporting
 					// parent object, not from the item, so versions of one file share the same
 					// base name.
 					if (version != null &&
-						version.zer9I().TqrxlZ()[be.aan()] != null)
+						version.zer9I().GetListItemProperties()[be.aan()] != null)
 					{
 						// When the property equals the compared marker, the base name is taken
 						// from a property value instead of from the object's own name. The
 						// extension is always stripped here and must be added back by the caller.
-						if (version.zer9I().TqrxlZ()[be.aan()].ToString().Equals(be.akh()))
+						if (version.zer9I().GetListItemProperties()[be.aan()].ToString().Equals(be.akh()))
 						{
-							configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(version.zer9I().TqrxlZ()[be.aki()].ToString()));
+							configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(version.zer9I().GetListItemProperties()[be.aki()].ToString()));
 						}
 						else
 						{
 							configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(version.zer9I().RpBinZ()));
 						}
 					}
-					else if (item.TqrxlZ()[be.aan()] != null && item.TqrxlZ()[be.aan()].ToString().Equals(be.akh()))
+					else if (item.GetListItemProperties()[be.aan()] != null && item.GetListItemProperties()[be.aan()].ToString().Equals(be.akh()))
 					{
-						configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(item.TqrxlZ()[be.aki()].ToString()));
+						configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(item.GetListItemProperties()[be.aki()].ToString()));
 					}
 					else
 					{
@@ -107,10 +107,10 @@ namespace Pelvera.SPListX.Exporting
 					// The indexer result is converted with ToString without a null check. A
 					// missing property throws, and the catch below then returns whatever was built
 					// so far.
-					strValue = strValue.Replace(be.ake(), item.TqrxlZ()[be.ze()].ToString());
+					strValue = strValue.Replace(be.ake(), item.GetListItemProperties()[be.ze()].ToString());
 					strValue = strValue.Replace(be.akf(), item.__n4c7869d08b6753c8fb8f4e0c().ToString());
 					strValue = strValue.Replace(be.ahn(), Path.GetFileNameWithoutExtension(fileName));
-					strValue = strValue.Replace(be.aho(), item.TqrxlZ()[be.adj()].ToString());
+					strValue = strValue.Replace(be.aho(), item.GetListItemProperties()[be.adj()].ToString());
 
 					// The folder placeholder is resolved only when it is present, because the Url
 					// parsing is not needed otherwise. Only the last segment of the item's parent
@@ -183,13 +183,13 @@ namespace Pelvera.SPListX.Exporting
 					// Prefers the first property when it is present and otherwise falls back to
 					// the second. The fallback is read without a presence check and throws if that
 					// property is also missing.
-					if (item.TqrxlZ().Contains(be.ayz()))
+					if (item.GetListItemProperties().Contains(be.ayz()))
 					{
-						strValue = strValue.Replace(be.bbc(), item.TqrxlZ()[be.ayz()].ToString());
+						strValue = strValue.Replace(be.bbc(), item.GetListItemProperties()[be.ayz()].ToString());
 					}
 					else
 					{
-						strValue = strValue.Replace(be.bbc(), item.TqrxlZ()[be.Ћ()].ToString());
+						strValue = strValue.Replace(be.bbc(), item.GetListItemProperties()[be.Ћ()].ToString());
 					}
 
 					// Cleans only the finished string, so path separators coming from any
@@ -867,13 +867,13 @@ namespace Pelvera.SPListX.Exporting
 
 			try
 			{
-				if (item.TqrxlZ().Contains(be.ayz()))
+				if (item.GetListItemProperties().Contains(be.ayz()))
 				{
-					userFileFolderRelativePath = item.TqrxlZ()[be.ayz()].ToString();
+					userFileFolderRelativePath = item.GetListItemProperties()[be.ayz()].ToString();
 				}
-				else if (item.TqrxlZ().Contains(be.Ћ()))
+				else if (item.GetListItemProperties().Contains(be.Ћ()))
 				{
-					userFileFolderRelativePath = item.TqrxlZ()[be.Ћ()].ToString();
+					userFileFolderRelativePath = item.GetListItemProperties()[be.Ћ()].ToString();
 				}
 				else if (item.__n90d944290d5a871ef9c998ce().Contains(be.azt()))
 				{

@@ -548,7 +548,7 @@ namespace Pelvera.SPListX.Exporting
         }
 
         /// <summary>
-        /// Tries two keys in TqrxlZ first, then one key in the field values. It returns an empty
+        /// Tries two keys in GetListItemProperties first, then one key in the field values. It returns an empty
         /// string if none is found, or if any lookup throws.
         /// </summary>
         string GetItemName(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
@@ -556,13 +556,13 @@ namespace Pelvera.SPListX.Exporting
             string result = string.Empty;
             try
             {
-                if (item.TqrxlZ().Contains(b.ar.abo()))
+                if (item.GetListItemProperties().Contains(b.ar.abo()))
                 {
-                    result = item.TqrxlZ()[b.ar.abo()].ToString();
+                    result = item.GetListItemProperties()[b.ar.abo()].ToString();
                 }
-                else if (item.TqrxlZ().Contains(b.ar.abp()))
+                else if (item.GetListItemProperties().Contains(b.ar.abp()))
                 {
-                    result = item.TqrxlZ()[b.ar.abp()].ToString();
+                    result = item.GetListItemProperties()[b.ar.abp()].ToString();
                 }
                 else if (item.__n90d944290d5a871ef9c998ce().Contains(b.ar.ace()))
                 {

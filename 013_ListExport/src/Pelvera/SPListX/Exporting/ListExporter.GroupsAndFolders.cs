@@ -177,9 +177,9 @@ namespace Pelvera.SPListX.Exporting
             {
                 hasItems = true;
                 hasSubFolders = true;
-                if (ppyWz != null && ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SP2010 && folder != null && folder.TqrxlZ() != null)
+                if (ppyWz != null && ppyWz.__nb51a80b70327edd44be69cbd().__n1c94c7bc37d47bde89cffede() == SPVersionFamily.SP2010 && folder != null && folder.GetListItemProperties() != null)
                 {
-                    Hashtable properties = folder.TqrxlZ();
+                    Hashtable properties = folder.GetListItemProperties();
                     int itemCount = 0;
                     int folderCount = 0;
                     if (!int.TryParse(properties[b.ar.wx()].ToString(), out itemCount))
@@ -338,7 +338,7 @@ namespace Pelvera.SPListX.Exporting
                                         if (fz.Metadata.CreateMetadataFile)
                                         {
                                             if (folder.__n65654c40500017ff5c31e1be() || fz.FolderOptions.CreateTopLevelFolderForEmptyListItems)
-                                                kh(folder.xmaZdZ(), folder.TqrxlZ(), folder.__n90d944290d5a871ef9c998ce(), folder.__na125081a0ea7a5c88b26f709(), targetPath, itemId, true);
+                                                kh(folder.xmaZdZ(), folder.GetListItemProperties(), folder.__n90d944290d5a871ef9c998ce(), folder.__na125081a0ea7a5c88b26f709(), targetPath, itemId, true);
                                         }
                                         kj(folder.__na125081a0ea7a5c88b26f709(), ef, df);
                                     }

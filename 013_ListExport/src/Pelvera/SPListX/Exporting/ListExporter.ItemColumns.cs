@@ -256,13 +256,13 @@ namespace Pelvera.SPListX.Exporting
 			{
 				// The path comes from the first key found, in this order. If none is present, an
 				// empty string is returned.
-				if (listItem.TqrxlZ().Contains(bg.auz()))
+				if (listItem.GetListItemProperties().Contains(bg.auz()))
 				{
-					result = listItem.TqrxlZ()[bg.auz()].ToString();
+					result = listItem.GetListItemProperties()[bg.auz()].ToString();
 				}
-				else if (listItem.TqrxlZ().Contains(bg.Г()))
+				else if (listItem.GetListItemProperties().Contains(bg.Г()))
 				{
-					result = listItem.TqrxlZ()[bg.Г()].ToString();
+					result = listItem.GetListItemProperties()[bg.Г()].ToString();
 				}
 				else if (listItem.__n90d944290d5a871ef9c998ce().Contains(bg.awf()))
 				{

@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
                                     columnName = column.d6vDpZ();
                                     // Convert.ToString turns a missing or null field into an empty
                                     // string, which the branches below store as DBNull.
-                                    value = System.Convert.ToString(item.TqrxlZ()[columnName]);
+                                    value = System.Convert.ToString(item.GetListItemProperties()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
                                         // The text is read as UTC and kept in UTC. Then the offset
@@ -263,7 +263,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
                                 {
                                     columnName = column.d6vDpZ();
-                                    value = System.Convert.ToString(folder.TqrxlZ()[columnName]);
+                                    value = System.Convert.ToString(folder.GetListItemProperties()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
                                 {
                                     columnName = column.d6vDpZ();
-                                    value = System.Convert.ToString(file.TqrxlZ()[columnName]);
+                                    value = System.Convert.ToString(file.GetListItemProperties()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))

@@ -208,7 +208,7 @@ namespace Pelvera.SPListX.Exporting
                                         {
                                             if (listItem.__n65654c40500017ff5c31e1be() || hc.FolderOptions.CreateTopLevelFolderForEmptyListItems)
                                             {
-                                                le(listItem.xmaZdZ(), listItem.TqrxlZ(), listItem.__n90d944290d5a871ef9c998ce(), listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, id, true);
+                                                le(listItem.xmaZdZ(), listItem.GetListItemProperties(), listItem.__n90d944290d5a871ef9c998ce(), listItem.__na125081a0ea7a5c88b26f709(), saveDirectory, id, true);
                                             }
                                         }
 

@@ -123,7 +123,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                                 // The version is put on the ignore list before it is
                                                 // copied, so the copy is not picked up again as new
                                                 // source content.
-                                                AddToIgnoreList(sSourceList, s_list.TqrxlZ(), version.__n90d944290d5a871ef9c998ce());
+                                                AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), version.__n90d944290d5a871ef9c998ce());
                                                 result = ProceedCopyingItem(s_root_dest, version, ref sTargetItem, ref s_out_dest);
                                                 is_folder_import_error = false;
                                             }
@@ -161,7 +161,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                     if (CanProceed && !forcesuspendreqqueted) {
                                         processedprogress += currentimportingitemid;
                                         sIsCurrentVersion = true;
-                                        AddToIgnoreList(sSourceList, s_list.TqrxlZ(), s_list.__n90d944290d5a871ef9c998ce());
+                                        AddToIgnoreList(sSourceList, s_list.GetListItemProperties(), s_list.__n90d944290d5a871ef9c998ce());
                                         result = ProceedCopyingItem(s_root_dest, s_list, ref sTargetItem, ref s_out_dest);
                                         is_folder_import_error = false;
                                         // Attachments are handled only after a successful copy,
@@ -526,7 +526,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                             sTargetItemColumn = item;
                             // A null field value throws here, and the catch block then leaves
                             // sColumnValue empty.
-                            sColumnValue = s_spitemad.TqrxlZ()[item.d6vDpZ()].ToString();
+                            sColumnValue = s_spitemad.GetListItemProperties()[item.d6vDpZ()].ToString();
                             if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 // For a user column, only the text after the first separator is
                                 // kept. If the target site cannot resolve that login, the stripped
@@ -584,7 +584,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                     foreach (r61hVZ.__nd840af5e531319a76129f339 item in sSourceList.__nec6e1c77fb34b500939e1aa0()) {
                         if (string.Compare(item.ytPx1Z(), sColumnName.Trim(), StringComparison.InvariantCultureIgnoreCase) == 0) {
                             sTargetItemColumn = item;
-                            sColumnValue = s_spitemad.TqrxlZ()[item.d6vDpZ()].ToString();
+                            sColumnValue = s_spitemad.GetListItemProperties()[item.d6vDpZ()].ToString();
                             if (item.__nb0abfb095c5eae6afe17cf63() == __neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.pbggFe) {
                                 if (sColumnValue.Contains(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF)) {
                                     sColumnValue = sColumnValue.Substring(sColumnValue.IndexOf(__neb8e40d572004dcfc5f37f2a.__nba7467d5afd9baa92144f67f.gqdftF) + 1);
