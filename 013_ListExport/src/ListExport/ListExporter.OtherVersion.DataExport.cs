@@ -574,17 +574,17 @@ namespace ListExport
 
                 if (ExportSettings.PermissionOptions.ExportPermission && ExportSettings.PermissionOptions.ExportItemPermissions)
                 {
-                    metadataWriter.hEjtvZ(permissionsColumn, itemPermissionsString);
+                    metadataWriter.SetValue(permissionsColumn, itemPermissionsString);
 
                     if (ExportSettings.PermissionOptions.CreateInheritedColumn)
                     {
                         if (itemUniqueRoleAssignment)
                         {
-                            metadataWriter.hEjtvZ(inheritanceColumn, ExportStrings.UniqueItemPermissions);
+                            metadataWriter.SetValue(inheritanceColumn, ExportStrings.UniqueItemPermissions);
                         }
                         else
                         {
-                            metadataWriter.hEjtvZ(inheritanceColumn, ExportStrings.InheritItemParentPermissions);
+                            metadataWriter.SetValue(inheritanceColumn, ExportStrings.InheritItemParentPermissions);
                         }
                     }
                 }
@@ -611,7 +611,7 @@ namespace ListExport
                         }
 
                         #region Full path
-                        metadataWriter.hEjtvZ(fullPathColumn, providerKeyValue);
+                        metadataWriter.SetValue(fullPathColumn, providerKeyValue);
 
                         #endregion Full path
 
@@ -619,7 +619,7 @@ namespace ListExport
 
                         if (ExportSettings.FileOptions.ExportPhysicalFile && list.__n44743630dc4ac83e8f128480() == 1)
                         {
-                            metadataWriter.hEjtvZ(HeaderPhysicalFile, customValues);
+                            metadataWriter.SetValue(HeaderPhysicalFile, customValues);
                         }
 
                         #endregion Physical file
@@ -631,7 +631,7 @@ namespace ListExport
                         // LastIndexOf return -1 and Remove throw, which terminates the item.
                         providerKeyValue = providerKeyValue.Remove(providerKeyValue.LastIndexOf(ExportStrings.ColumnSeperator));
 
-                        metadataWriter.hEjtvZ(folderPathColumn, providerKeyValue);
+                        metadataWriter.SetValue(folderPathColumn, providerKeyValue);
 
                         #endregion Path
 
@@ -642,26 +642,26 @@ namespace ListExport
                             // key with a null value writes empty text rather than falling through.
                             if (fieldList.Contains(ExportStrings.Title1))
                             {
-                                metadataWriter.hEjtvZ(titleColumn, fieldList[ExportStrings.Title1] != null ? fieldList[ExportStrings.Title1].ToString() : string.Empty);
+                                metadataWriter.SetValue(titleColumn, fieldList[ExportStrings.Title1] != null ? fieldList[ExportStrings.Title1].ToString() : string.Empty);
                             }
                             else if (fieldList.Contains(ExportStrings.Title2))
                             {
-                                metadataWriter.hEjtvZ(titleColumn, fieldList[ExportStrings.Title2] != null ? fieldList[ExportStrings.Title2].ToString() : string.Empty);
+                                metadataWriter.SetValue(titleColumn, fieldList[ExportStrings.Title2] != null ? fieldList[ExportStrings.Title2].ToString() : string.Empty);
                             }
                             else
                             {
-                                metadataWriter.hEjtvZ(titleColumn, fieldList[ExportStrings.Title] != null ? fieldList[ExportStrings.Title].ToString() : string.Empty);
+                                metadataWriter.SetValue(titleColumn, fieldList[ExportStrings.Title] != null ? fieldList[ExportStrings.Title].ToString() : string.Empty);
                             }
                         }
                         else
                         {
                             if (fieldList.Contains(ExportStrings.Title2))
                             {
-                                metadataWriter.hEjtvZ(titleColumn, fieldList[ExportStrings.Title2] != null ? fieldList[ExportStrings.Title2].ToString() : string.Empty);
+                                metadataWriter.SetValue(titleColumn, fieldList[ExportStrings.Title2] != null ? fieldList[ExportStrings.Title2].ToString() : string.Empty);
                             }
                             else
                             {
-                                metadataWriter.hEjtvZ(titleColumn, fieldList[ExportStrings.Title] != null ? fieldList[ExportStrings.Title].ToString() : string.Empty);
+                                metadataWriter.SetValue(titleColumn, fieldList[ExportStrings.Title] != null ? fieldList[ExportStrings.Title].ToString() : string.Empty);
                             }
                         }
 
@@ -675,11 +675,11 @@ namespace ListExport
                         {
                             try
                             {
-                                metadataWriter.hEjtvZ(sourceUrlColumn, versionInfo.ContainsKey(ExportStrings.SourceURL) ? versionInfo[ExportStrings.SourceURL] : string.Empty);
-                                metadataWriter.hEjtvZ(exportedByColumn, versionInfo.ContainsKey(ExportStrings.VersionTitle) ? versionInfo[ExportStrings.VersionTitle] : string.Empty);
-                                metadataWriter.hEjtvZ(exportedOnColumn, versionInfo.ContainsKey(ExportStrings.CreatedSource) ? versionInfo[ExportStrings.CreatedSource] : string.Empty);
-                                metadataWriter.hEjtvZ(exportedWebColumn, versionInfo.ContainsKey(ExportStrings.Id) ? versionInfo[ExportStrings.Id] : string.Empty);
-                                metadataWriter.hEjtvZ(exportedWebUrlColumn, versionInfo.ContainsKey(ExportStrings.ProcessedCount) ? versionInfo[ExportStrings.ProcessedCount] : string.Empty);
+                                metadataWriter.SetValue(sourceUrlColumn, versionInfo.ContainsKey(ExportStrings.SourceURL) ? versionInfo[ExportStrings.SourceURL] : string.Empty);
+                                metadataWriter.SetValue(exportedByColumn, versionInfo.ContainsKey(ExportStrings.VersionTitle) ? versionInfo[ExportStrings.VersionTitle] : string.Empty);
+                                metadataWriter.SetValue(exportedOnColumn, versionInfo.ContainsKey(ExportStrings.CreatedSource) ? versionInfo[ExportStrings.CreatedSource] : string.Empty);
+                                metadataWriter.SetValue(exportedWebColumn, versionInfo.ContainsKey(ExportStrings.Id) ? versionInfo[ExportStrings.Id] : string.Empty);
+                                metadataWriter.SetValue(exportedWebUrlColumn, versionInfo.ContainsKey(ExportStrings.ProcessedCount) ? versionInfo[ExportStrings.ProcessedCount] : string.Empty);
                             }
                             catch (Exception ex)
                             {
@@ -694,7 +694,7 @@ namespace ListExport
                         // instead.
                         if (ExportSettings.Metadata.MetadataFileFormat != MetadataOptions.MetadataFileType.XLSX)
                         {
-                            metadataWriter.hEjtvZ(fileNameColumn, customValues);
+                            metadataWriter.SetValue(fileNameColumn, customValues);
                         }
 
                         if (metadataWriter.vf8GbZ)

@@ -657,8 +657,8 @@ namespace ListExport
                 {
                     // Values are written in header order: source, target, one empty value, created
                     // date, modified date. Then the row is committed.
-                    xe.MetadataFileWriter.hEjtvZ(xe.ESVwgZ, sourcePath);
-                    xe.MetadataFileWriter.hEjtvZ(xe.KnaehZ, targetPath);
+                    xe.MetadataFileWriter.SetValue(xe.ESVwgZ, sourcePath);
+                    xe.MetadataFileWriter.SetValue(xe.KnaehZ, targetPath);
                     xe.MetadataFileWriter.__na6d1418037554e03621158fd(null, false);
                     xe.MetadataFileWriter.ButXn(createdDate, false);
                     xe.MetadataFileWriter.ButXn(modifiedDate, false);

@@ -31,7 +31,7 @@ namespace ListExport
                     // Permission columns are written here explicitly and then removed from FBTW2Z.
                     // That keeps the column loop further down from writing them a second time with
                     // values from the values dictionary.
-                    metadataWriter.hEjtvZ(permissionsColumn, GetItemPermissions(entry, properties[a.ExportStrings.abl()].ToString()));
+                    metadataWriter.SetValue(permissionsColumn, GetItemPermissions(entry, properties[a.ExportStrings.abl()].ToString()));
                     metadataWriter.FBTW2Z.Remove(a.ExportStrings.bfr());
                     // The inherited column is only touched when that option is on. Otherwise its
                     // name stays in FBTW2Z and the generic loop fills it.
@@ -42,11 +42,11 @@ namespace ListExport
                         // the inherited column for this item.
                         if (itemUniqueRoleAssignment)
                         {
-                            metadataWriter.hEjtvZ(inheritedColumn, a.ExportStrings.bft());
+                            metadataWriter.SetValue(inheritedColumn, a.ExportStrings.bft());
                         }
                         else
                         {
-                            metadataWriter.hEjtvZ(inheritedColumn, a.ExportStrings.bfu());
+                            metadataWriter.SetValue(inheritedColumn, a.ExportStrings.bfu());
                         }
 
                     }
@@ -64,26 +64,26 @@ namespace ListExport
                     metadataWriter.IsList = true;
                 }
 
-                metadataWriter.hEjtvZ(itemUrlColumn, itemUrl);
+                metadataWriter.SetValue(itemUrlColumn, itemUrl);
                 // The file location column is written only when physical files are exported and
                 // the entry reports 1, the same test that clears IsList.
                 if (ExportSettings.FileOptions.ExportPhysicalFile &&
                     entry.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    metadataWriter.hEjtvZ(fileLocationColumn, fileLocation);
+                    metadataWriter.SetValue(fileLocationColumn, fileLocation);
                 }
 
                 // Cutting the URL at its last separator leaves the parent URL. If the separator is
                 // absent, LastIndexOf returns -1 and Remove throws, so the catch below ends the
                 // row early.
                 itemUrl = itemUrl.Remove(itemUrl.LastIndexOf(a.ExportStrings.ј()));
-                metadataWriter.hEjtvZ(parentUrlColumn, itemUrl);
+                metadataWriter.SetValue(parentUrlColumn, itemUrl);
                 // The first name key is preferred whenever it is present, even when its value is
                 // null; a null value is written as an empty string. The second key is used only
                 // when the first is absent.
                 if (properties.Contains(a.ExportStrings.bfv()))
                 {
-                    metadataWriter.hEjtvZ(nameColumn,
+                    metadataWriter.SetValue(nameColumn,
                         properties[a.ExportStrings.bfv()] == null
                             ? ""
                             : properties[a.ExportStrings.bfv()]
@@ -91,12 +91,12 @@ namespace ListExport
                 }
                 else
                 {
-                    metadataWriter.hEjtvZ(nameColumn, properties[a.ExportStrings.Ф()] == null ? "" : properties[a.ExportStrings.Ф()].ToString());
+                    metadataWriter.SetValue(nameColumn, properties[a.ExportStrings.Ф()] == null ? "" : properties[a.ExportStrings.Ф()].ToString());
                 }
 
                 // Only trailing semicolons are removed, so "a;b;;" becomes "a;b" and "a;;b" keeps
                 // its inner pair.
-                metadataWriter.hEjtvZ(trimmedLocationColumn, fileLocation.TrimEnd(';'));
+                metadataWriter.SetValue(trimmedLocationColumn, fileLocation.TrimEnd(';'));
                 // Everything from the excluded columns to the final D9k1V call runs only when
                 // vf8GbZ is true. Otherwise only the fixed columns above are written.
                 if (metadataWriter.vf8GbZ ==
@@ -116,7 +116,7 @@ namespace ListExport
 
                     // Indexing the dictionary throws KeyNotFoundException when this key is
                     // missing, which ends the row through the catch.
-                    metadataWriter.hEjtvZ(keyColumn, values[a.ExportStrings.bxl()]);
+                    metadataWriter.SetValue(keyColumn, values[a.ExportStrings.bxl()]);
                     // The four fixed date and user columns are filled only for list metadata
                     // exported with all user-defined columns. Each keeps its default text when its
                     // key is not in values.
@@ -271,10 +271,10 @@ namespace ListExport
                             }
                         }
 
-                        metadataWriter.hEjtvZ(firstDateColumn, firstDate);
-                        metadataWriter.hEjtvZ(secondDateColumn, secondDate);
-                        metadataWriter.hEjtvZ(firstUserColumn, firstUser);
-                        metadataWriter.hEjtvZ(secondUserColumn, secondUser);
+                        metadataWriter.SetValue(firstDateColumn, firstDate);
+                        metadataWriter.SetValue(secondDateColumn, secondDate);
+                        metadataWriter.SetValue(firstUserColumn, firstUser);
+                        metadataWriter.SetValue(secondUserColumn, secondUser);
                     }
 
                     // The second argument is true only when physical files are not exported.

@@ -736,16 +736,16 @@ namespace Pelvera.SPListX.Exporting
             {
                 if ((fz.PermissionOptions.ExportPermission) && (fz.PermissionOptions.ExportItemPermissions) && (ppyWz.__n3bb7b983834f2523ff7a01f9() == true))
                 {
-                    MetadataFileWriter.hEjtvZ(gf, gv);
+                    MetadataFileWriter.SetValue(gf, gv);
                     if (fz.PermissionOptions.CreateInheritedColumn)
                     {
                         if (uniqueRoleAssignment)
                         {
-                            MetadataFileWriter.hEjtvZ(E9JvAZ, b.ar.abm());
+                            MetadataFileWriter.SetValue(E9JvAZ, b.ar.abm());
                         }
                         else
                         {
-                            MetadataFileWriter.hEjtvZ(E9JvAZ, b.ar.abn());
+                            MetadataFileWriter.SetValue(E9JvAZ, b.ar.abn());
                         }
                     }
                 }
@@ -764,11 +764,11 @@ namespace Pelvera.SPListX.Exporting
                         {
                             MetadataFileWriter.IsList = true;
                         }
-                        MetadataFileWriter.hEjtvZ(ge, itemPath);
+                        MetadataFileWriter.SetValue(ge, itemPath);
 
                         if ((fz.FileOptions.ExportPhysicalFile) && (listInfo.__n44743630dc4ac83e8f128480() == 1))
                         {
-                            MetadataFileWriter.hEjtvZ(gg, physicalPath);
+                            MetadataFileWriter.SetValue(gg, physicalPath);
                         }
 
                         if (listInfo.__n44743630dc4ac83e8f128480() != 1)
@@ -777,23 +777,23 @@ namespace Pelvera.SPListX.Exporting
                             // parent path. If the separator is missing, LastIndexOf returns -1 and
                             // Remove throws, which is caught below.
                             itemPath = itemPath.Remove(itemPath.LastIndexOf(b.ar.vp()));
-                            MetadataFileWriter.hEjtvZ(h0iKuZ, itemPath);
+                            MetadataFileWriter.SetValue(h0iKuZ, itemPath);
                             if (itemValues.Contains(b.ar.abo()))
                             {
-                                MetadataFileWriter.hEjtvZ(gj, itemValues[b.ar.abo()] != null ? itemValues[b.ar.abo()].ToString() : "");
+                                MetadataFileWriter.SetValue(gj, itemValues[b.ar.abo()] != null ? itemValues[b.ar.abo()].ToString() : "");
                             }
                             else
                             {
-                                MetadataFileWriter.hEjtvZ(gj, itemValues[b.ar.abp()] != null ? itemValues[b.ar.abp()].ToString() : "");
+                                MetadataFileWriter.SetValue(gj, itemValues[b.ar.abp()] != null ? itemValues[b.ar.abp()].ToString() : "");
                             }
                             // A trailing ';' left by path concatenation is removed.
                             if (fz.FileOptions.ExportPhysicalFile)
                             {
-                                MetadataFileWriter.hEjtvZ(gi, physicalPath.TrimEnd(new char[1] { ';' }));
+                                MetadataFileWriter.SetValue(gi, physicalPath.TrimEnd(new char[1] { ';' }));
                             }
                         }
                         string fileReference = GetFileReference(propertyValues);
-                        MetadataFileWriter.hEjtvZ(gh, fileReference);
+                        MetadataFileWriter.SetValue(gh, fileReference);
                         if (MetadataFileWriter.vf8GbZ)
                         {
                             MetadataFileWriter.__na6d1418037554e03621158fd();

@@ -642,16 +642,16 @@ namespace Pelvera.SPListX.Exporting
 				z9OHQ = new StringBuilder();
 				if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
 				{
-					MetadataFileWriter.hEjtvZ(id, jh);
+					MetadataFileWriter.SetValue(id, jh);
 					if (hw.PermissionOptions.CreateInheritedColumn)
 					{
 						if (itemUniqueRoleAssignment)
 						{
-							MetadataFileWriter.hEjtvZ(E9JvAZ, bg.aux());
+							MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
 						}
 						else
 						{
-							MetadataFileWriter.hEjtvZ(E9JvAZ, bg.auy());
+							MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
 						}
 					}
 				}
@@ -669,42 +669,42 @@ namespace Pelvera.SPListX.Exporting
 						{
 							MetadataFileWriter.IsList = true;
 						}
-						MetadataFileWriter.hEjtvZ(ic, fileUrl);
+						MetadataFileWriter.SetValue(ic, fileUrl);
 						if (hw.FileOptions.ExportPhysicalFile && context.__n44743630dc4ac83e8f128480() == 1)
 						{
-							MetadataFileWriter.hEjtvZ(ie, filePath);
+							MetadataFileWriter.SetValue(ie, filePath);
 						}
 						// Cuts fileUrl at its last bg.җ() separator, so the parent part goes to
 						// the h0iKuZ column while the full URL already went to ic. If the
 						// separator is absent, LastIndexOf returns -1 and Remove throws, which the
 						// surrounding catch turns into a failed row.
 						fileUrl = fileUrl.Remove(fileUrl.LastIndexOf(bg.җ()));
-						MetadataFileWriter.hEjtvZ(h0iKuZ, fileUrl);
+						MetadataFileWriter.SetValue(h0iKuZ, fileUrl);
 						if (fieldValues.Contains(bg.auz()))
 						{
-							MetadataFileWriter.hEjtvZ(ii, (fieldValues[bg.auz()] != null) ? fieldValues[bg.auz()].ToString() : "");
+							MetadataFileWriter.SetValue(ii, (fieldValues[bg.auz()] != null) ? fieldValues[bg.auz()].ToString() : "");
 						}
 						else
 						{
 							// If neither key is present, the Hashtable indexer returns null and an
 							// empty string is written.
-							MetadataFileWriter.hEjtvZ(ii, (fieldValues[bg.Г()] != null) ? fieldValues[bg.Г()].ToString() : "");
+							MetadataFileWriter.SetValue(ii, (fieldValues[bg.Г()] != null) ? fieldValues[bg.Г()].ToString() : "");
 						}
-						MetadataFileWriter.hEjtvZ(ih, filePath);
+						MetadataFileWriter.SetValue(ih, filePath);
 						string value = GetTitle(properties);
-						MetadataFileWriter.hEjtvZ(ig, value);
+						MetadataFileWriter.SetValue(ig, value);
 						if (hw.Metadata.MetadataType == MetadataOptions.MetadataTypeOptions.Item && hw.Metadata.ExportMetadataColumns == MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined)
 						{
 							string text = string.Empty;
 							string secondDate = string.Empty;
 							GetDates(properties, context, ref text, ref secondDate);
-							MetadataFileWriter.hEjtvZ(ij, text);
-							MetadataFileWriter.hEjtvZ(ik, secondDate);
+							MetadataFileWriter.SetValue(ij, text);
+							MetadataFileWriter.SetValue(ik, secondDate);
 							string text2 = string.Empty;
 							string secondUser = string.Empty;
 							GetUsers(properties, ref text2, ref secondUser);
-							MetadataFileWriter.hEjtvZ(il, text2);
-							MetadataFileWriter.hEjtvZ(im, secondUser);
+							MetadataFileWriter.SetValue(il, text2);
+							MetadataFileWriter.SetValue(im, secondUser);
 						}
 						if (MetadataFileWriter.vf8GbZ)
 						{

@@ -25,7 +25,7 @@ namespace Pelvera.SPListX.Exporting
                 // generic column loop below does not write it a second time.
                 if (hw.PermissionOptions.ExportPermission && hw.PermissionOptions.ExportItemPermissions && ppyWz.__n3bb7b983834f2523ff7a01f9())
                 {
-                    MetadataFileWriter.hEjtvZ(id, qb(provider, htItemValues[bg.aac()].ToString()));
+                    MetadataFileWriter.SetValue(id, qb(provider, htItemValues[bg.aac()].ToString()));
                     MetadataFileWriter.FBTW2Z.Remove(bg.auv());
                     if (hw.PermissionOptions.CreateInheritedColumn)
                     {
@@ -33,11 +33,11 @@ namespace Pelvera.SPListX.Exporting
 
                         if (itemUniqueRoleAssignment)
                         {
-                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.aux());
+                            MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
                         }
                         else
                         {
-                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.auy());
+                            MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
                         }
                      }
                 }
@@ -53,11 +53,11 @@ namespace Pelvera.SPListX.Exporting
                     MetadataFileWriter.IsList = true;
                 }
                 
-                MetadataFileWriter.hEjtvZ(ic, itemURL);
+                MetadataFileWriter.SetValue(ic, itemURL);
 
                 if (hw.FileOptions.ExportPhysicalFile && provider.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    MetadataFileWriter.hEjtvZ(ie, sFileName);
+                    MetadataFileWriter.SetValue(ie, sFileName);
                 }
 
                 // Cuts the URL back to its parent by dropping everything from the last separator.
@@ -65,24 +65,24 @@ namespace Pelvera.SPListX.Exporting
                 // so nothing more is written for that item.
                 itemURL = itemURL.Remove(itemURL.LastIndexOf(bg.җ()));
 
-                MetadataFileWriter.hEjtvZ(h0iKuZ, itemURL);
+                MetadataFileWriter.SetValue(h0iKuZ, itemURL);
                
                 // The value comes from the bg.auz() key when present; otherwise the bg.Г() key is
                 // used. A null value in either becomes an empty string.
                 if (htItemValues.Contains(bg.auz()))
                 {
-                    MetadataFileWriter.hEjtvZ(ii, htItemValues[bg.auz()] != null ? htItemValues[bg.auz()].ToString() : "");
+                    MetadataFileWriter.SetValue(ii, htItemValues[bg.auz()] != null ? htItemValues[bg.auz()].ToString() : "");
                 }
                 else
                 {
-                    MetadataFileWriter.hEjtvZ(ii,
+                    MetadataFileWriter.SetValue(ii,
                                     htItemValues[bg.Г()]
                                         != null ? htItemValues[bg.Г()].ToString() : "");
                 }
 
                     // Trailing ';' characters are trimmed from the file name. Example: "a.docx;;"
                     // is written as "a.docx".
-                    MetadataFileWriter.hEjtvZ(ih, sFileName.TrimEnd(new char[] { ';' }));
+                    MetadataFileWriter.SetValue(ih, sFileName.TrimEnd(new char[] { ';' }));
 
                 if (MetadataFileWriter.vf8GbZ)
                 {
@@ -97,7 +97,7 @@ namespace Pelvera.SPListX.Exporting
                         }
                     }
 
-                    MetadataFileWriter.hEjtvZ(ig, customValues[bg.ava()]);
+                    MetadataFileWriter.SetValue(ig, customValues[bg.ava()]);
 
                     if ((hw.Metadata.MetadataType == Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataType.CreateAndManageSiteMetadata) &&
                            (hw.Metadata.ExportMetadataColumns == Pelvera.SPListX.Exporting.Model.MetadataOptions.ExportMetadataColumnsOptions.ExportAllUserDefined))
@@ -169,10 +169,10 @@ namespace Pelvera.SPListX.Exporting
                         // All four fields are always written in this order, even when a key was
                         // missing. Missing keys keep the bg.Ұ() default, so column positions stay
                         // aligned.
-                        MetadataFileWriter.hEjtvZ(ij, customCreateformat);
-                        MetadataFileWriter.hEjtvZ(ik, customManageformat);
-                        MetadataFileWriter.hEjtvZ(il, customConfigureformat);
-                        MetadataFileWriter.hEjtvZ(im, customReadFormat);
+                        MetadataFileWriter.SetValue(ij, customCreateformat);
+                        MetadataFileWriter.SetValue(ik, customManageformat);
+                        MetadataFileWriter.SetValue(il, customConfigureformat);
+                        MetadataFileWriter.SetValue(im, customReadFormat);
                     }
 
                     MetadataFileWriter.__na6d1418037554e03621158fd();

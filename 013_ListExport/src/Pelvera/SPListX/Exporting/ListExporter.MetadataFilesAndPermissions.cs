@@ -780,22 +780,22 @@ namespace Pelvera.SPListX.Exporting
                     if (hw.PermissionOptions.ExportSitePermissions)
                     {
                         {
-                            MetadataFileWriter.hEjtvZ(ic, list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
-                            MetadataFileWriter.hEjtvZ(ie, ia);
-                            MetadataFileWriter.hEjtvZ(id, qa(true, false, list));
+                            MetadataFileWriter.SetValue(ic, list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
+                            MetadataFileWriter.SetValue(ie, ia);
+                            MetadataFileWriter.SetValue(id, qa(true, false, list));
                             if (hw.PermissionOptions.CreateInheritedColumn)
                             {
                                 {
                                     if (siteandlistuniqueRoleAssignment)
                                     {
                                         {
-                                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.aux());
+                                            MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
                                         }
                                     }
                                     else
                                     {
                                         {
-                                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.auy());
+                                            MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
                                         }
                                     }
                                 }
@@ -804,37 +804,37 @@ namespace Pelvera.SPListX.Exporting
                             // calls. The fields are cleared only after the commit.
                             MetadataFileWriter.__na6d1418037554e03621158fd();
                             MetadataFileWriter.D9k1V();
-                            MetadataFileWriter.hEjtvZ(id, "");
-                            MetadataFileWriter.hEjtvZ(E9JvAZ, "");
+                            MetadataFileWriter.SetValue(id, "");
+                            MetadataFileWriter.SetValue(E9JvAZ, "");
                         }
                     }
                     if (hw.PermissionOptions.ExportListPermissions)
                     {
                         {
-                            MetadataFileWriter.hEjtvZ(ic, list.__na125081a0ea7a5c88b26f709());
-                            MetadataFileWriter.hEjtvZ(ie, ia);
-                            MetadataFileWriter.hEjtvZ(id, qa(false, true, list));
+                            MetadataFileWriter.SetValue(ic, list.__na125081a0ea7a5c88b26f709());
+                            MetadataFileWriter.SetValue(ie, ia);
+                            MetadataFileWriter.SetValue(id, qa(false, true, list));
                             if (hw.PermissionOptions.CreateInheritedColumn)
                             {
                                 {
                                     if (siteandlistuniqueRoleAssignment)
                                     {
                                         {
-                                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.aux());
+                                            MetadataFileWriter.SetValue(E9JvAZ, bg.aux());
                                         }
                                     }
                                     else
                                     {
                                         {
-                                            MetadataFileWriter.hEjtvZ(E9JvAZ, bg.auy());
+                                            MetadataFileWriter.SetValue(E9JvAZ, bg.auy());
                                         }
                                     }
                                 }
                             }
                             MetadataFileWriter.__na6d1418037554e03621158fd();
                             MetadataFileWriter.D9k1V();
-                            MetadataFileWriter.hEjtvZ(id, "");
-                            MetadataFileWriter.hEjtvZ(E9JvAZ, "");
+                            MetadataFileWriter.SetValue(id, "");
+                            MetadataFileWriter.SetValue(E9JvAZ, "");
                         }
                     }
                 }

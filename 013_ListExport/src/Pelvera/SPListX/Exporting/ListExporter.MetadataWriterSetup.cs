@@ -111,8 +111,8 @@ namespace Pelvera.SPListX.Exporting
 				{
 					// Values go to the columns registered in PrepareMetadataExporter, so KnaehZ is
 					// only set when physical files are exported.
-					st.MetadataFileWriter.hEjtvZ(st.ESVwgZ, numParam1);
-					st.MetadataFileWriter.hEjtvZ(st.KnaehZ, numParam2);
+					st.MetadataFileWriter.SetValue(st.ESVwgZ, numParam1);
+					st.MetadataFileWriter.SetValue(st.KnaehZ, numParam2);
 					st.MetadataFileWriter.__na6d1418037554e03621158fd();
 					st.MetadataFileWriter.ButXn(strParam1);
 					st.MetadataFileWriter.ButXn(strParam2);

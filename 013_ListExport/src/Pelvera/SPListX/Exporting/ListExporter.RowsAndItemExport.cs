@@ -229,41 +229,41 @@ namespace Pelvera.SPListX.Exporting
            {
                if (this.fz.PermissionOptions.ExportSitePermissions)
                {
-                   this.MetadataFileWriter.hEjtvZ(this.ge, p_list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
-                   this.MetadataFileWriter.hEjtvZ(this.gg, this.gc);
-                   this.MetadataFileWriter.hEjtvZ(this.gf, this.kv(true, false, p_list));
+                   this.MetadataFileWriter.SetValue(this.ge, p_list.KsvQaZ().__n35486bd99d56c30be7b46863().ToString());
+                   this.MetadataFileWriter.SetValue(this.gg, this.gc);
+                   this.MetadataFileWriter.SetValue(this.gf, this.kv(true, false, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
                    {
                        // uniqueRoleAssignment is read after kv has run for this scope.
                        if (uniqueRoleAssignment)
-                           this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, b.ar.abm());
+                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abm());
                        else
-                           this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, b.ar.abn());
+                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
                    }
                    this.MetadataFileWriter.__na6d1418037554e03621158fd();
                    this.MetadataFileWriter.D9k1V();
                    // gf and E9JvAZ are cleared after the row so later rows written through MetadataFileWriter
                    // do not carry this row's permission text. ge and gg are overwritten by the
                    // next row instead.
-                   this.MetadataFileWriter.hEjtvZ(this.gf, "");
-                   this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, "");
+                   this.MetadataFileWriter.SetValue(this.gf, "");
+                   this.MetadataFileWriter.SetValue(this.E9JvAZ, "");
                }
                if (this.fz.PermissionOptions.ExportListPermissions)
                {
-                   this.MetadataFileWriter.hEjtvZ(this.ge, p_list.__na125081a0ea7a5c88b26f709());
-                   this.MetadataFileWriter.hEjtvZ(this.gg, this.gc);
-                   this.MetadataFileWriter.hEjtvZ(this.gf, this.kv(false, true, p_list));
+                   this.MetadataFileWriter.SetValue(this.ge, p_list.__na125081a0ea7a5c88b26f709());
+                   this.MetadataFileWriter.SetValue(this.gg, this.gc);
+                   this.MetadataFileWriter.SetValue(this.gf, this.kv(false, true, p_list));
                    if (this.fz.PermissionOptions.CreateInheritedColumn)
                    {
                        if (uniqueRoleAssignment)
-                           this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, b.ar.abm());
+                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abm());
                        else
-                           this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, b.ar.abn());
+                           this.MetadataFileWriter.SetValue(this.E9JvAZ, b.ar.abn());
                    }
                    this.MetadataFileWriter.__na6d1418037554e03621158fd();
                    this.MetadataFileWriter.D9k1V();
-                   this.MetadataFileWriter.hEjtvZ(this.gf, "");
-                   this.MetadataFileWriter.hEjtvZ(this.E9JvAZ, "");
+                   this.MetadataFileWriter.SetValue(this.gf, "");
+                   this.MetadataFileWriter.SetValue(this.E9JvAZ, "");
 
                }
            }
