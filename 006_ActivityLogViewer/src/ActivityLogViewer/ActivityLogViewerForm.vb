@@ -434,7 +434,7 @@ Partial Public Class ActivityLogViewerForm
             Dim logRow As DataRow
             ' This is called with the grid handle before loading and with IntPtr.Zero in the
             ' Finally. Keep the pair so the second call runs even when loading fails.
-            GridUpdateHelper.bFim7Z(LogGrid.Handle)
+            GridUpdateHelper.LockWindowPainting(LogGrid.Handle)
             GridUpdateHelper.KSrfOZ(LogGrid)
 
             ' Invoke runs the column reset on the grid's thread and waits for it to finish before
@@ -503,7 +503,7 @@ Partial Public Class ActivityLogViewerForm
                 table = Nothing
             End If
             If LogGrid.Rows.Count > 0 Then LogGrid.Rows(0).Selected = True
-            GridUpdateHelper.bFim7Z(IntPtr.Zero)
+            GridUpdateHelper.LockWindowPainting(IntPtr.Zero)
             UpdateStatus()
         End Try
     End Sub

@@ -79,7 +79,7 @@ Namespace Core
             DocumentTools.DataGridHelper.ClearRows(grid)
         End Sub
 
-        Public Shared Sub bFim7Z(ByVal handle As IntPtr)
+        Public Shared Sub LockWindowPainting(ByVal handle As IntPtr)
             SetForegroundWindow(handle)
         End Sub
 

@@ -357,7 +357,7 @@ Partial Public Class ActivityLogView : Inherits AppCore.TreeWriterBase
         End Sub
 
         Public Sub OnEnd() Implements NodeWriter.OnEnd
-            AppCore.NativeMethods.bFim7Z(IntPtr.Zero)
+            AppCore.NativeMethods.LockWindowPainting(IntPtr.Zero)
         End Sub
 
         Public Sub OnEndPage() Implements NodeWriter.OnEndPage

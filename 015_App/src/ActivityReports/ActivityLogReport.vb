@@ -215,7 +215,7 @@ Namespace ActivityReports
             Select Case pageViewName
                 Case ReportStrings.crx()
                     Dim grid As DataGridView = CType(summaryPage.ContentView, System.Windows.Forms.DataGridView)
-                    AppEnvironment.NativeHandles.bFim7Z(grid.Handle)
+                    AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
                     grid.Columns.Add(ReportStrings.crf(), ReportStrings.crf())
@@ -232,7 +232,7 @@ Namespace ActivityReports
 
                 Case ReportStrings.crv()
                     Dim grid As DataGridView = CType(settingsPage.ContentView, System.Windows.Forms.DataGridView)
-                    AppEnvironment.NativeHandles.bFim7Z(grid.Handle)
+                    AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
                     grid.Columns.Add(ReportStrings.crf(), ReportStrings.crf())
@@ -247,12 +247,12 @@ Namespace ActivityReports
                     grid.BackgroundColor = System.Drawing.Color.FromKnownColor(KnownColor.Window)
                     ' This pairs with the call that takes the grid handle at the start of this
                     ' case, and runs after the rebuild is complete.
-                    AppEnvironment.NativeHandles.bFim7Z(System.IntPtr.Zero)
+                    AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
                 Case ReportStrings.crr()
                     Dim grid As DataGridView = CType(catalogPage.ContentView, System.Windows.Forms.DataGridView)
                     grid.Dock = DockStyle.Fill
-                    AppEnvironment.NativeHandles.bFim7Z(grid.Handle)
+                    AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
                     ' Without physical export the catalog grid has neither the cwm nor the cwn
@@ -285,7 +285,7 @@ Namespace ActivityReports
                     ' are hidden.
                     catalogTipBrowser.Visible = False
                     catalogTipButton.Visible = False
-                    AppEnvironment.NativeHandles.bFim7Z(System.IntPtr.Zero)
+                    AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
                     ' The catalog page shows only the error and warning buttons.
                     catalogIgnoredButton.Visible = False
                     catalogSuccessButton.Visible = False
@@ -355,7 +355,7 @@ Namespace ActivityReports
                 ' unchanged.
                 Case ReportStrings.deo()
                     Dim grid As DataGridView = CType(activityLogPage.ContentView, System.Windows.Forms.DataGridView)
-                    AppEnvironment.NativeHandles.bFim7Z(grid.Handle)
+                    AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
                     If taskSettings.FileOptions.ExportPhysicalFile = True Then
@@ -378,13 +378,13 @@ Namespace ActivityReports
                     ' makes it the view shown over the tree.
                     grid.BringToFront()
 
-                    AppEnvironment.NativeHandles.bFim7Z(System.IntPtr.Zero)
+                    AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
                 ' Λ is added with no settings check, because this page is listed only when
                 ' physical files are exported.
                 Case ReportStrings.cul()
                     Dim grid As DataGridView = CType(fileSummaryPage.ContentView, System.Windows.Forms.DataGridView)
-                    AppEnvironment.NativeHandles.bFim7Z(grid.Handle)
+                    AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
 
@@ -397,11 +397,11 @@ Namespace ActivityReports
                     avr(grid, ReportStrings.Ο(), ReportStrings.Ο(), GetType(String))
                     avr(grid, ReportStrings.Π(), ReportStrings.cro(), GetType(DateTime))
 
-                    AppEnvironment.NativeHandles.bFim7Z(System.IntPtr.Zero)
+                    AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
                 Case ReportStrings.crh()
                     Dim grid As DataGridView = CType(errorSummaryPage.ContentView, System.Windows.Forms.DataGridView)
-                    AppEnvironment.NativeHandles.bFim7Z(grid.Handle)
+                    AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
                     grid.Columns.Add(ReportStrings.crf(), ReportStrings.crf())
@@ -414,12 +414,12 @@ Namespace ActivityReports
                     grid.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.None
                     AppEnvironment.NativeHandles.__n7a91232eaadbc23fdccf0215(grid)
                     grid.BackgroundColor = System.Drawing.Color.FromKnownColor(KnownColor.Window)
-                    AppEnvironment.NativeHandles.bFim7Z(System.IntPtr.Zero)
+                    AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
                 Case ReportStrings.cum()
                     Dim grid As DataGridView = CType(exportPage.ContentView, System.Windows.Forms.DataGridView)
                     grid.Dock = DockStyle.Fill
-                    AppEnvironment.NativeHandles.bFim7Z(grid.Handle)
+                    AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
                     grid.Rows.Clear()
                     grid.Columns.Clear()
                     avr(grid, ReportStrings.cwo(), ReportStrings.crg(), GetType(String))
@@ -440,7 +440,7 @@ Namespace ActivityReports
                     exportStatusStrip.Visible = False
                     exportTipButton.Visible = False
                     exportTipBrowser.Visible = False
-                    AppEnvironment.NativeHandles.bFim7Z(System.IntPtr.Zero)
+                    AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
 
                 Case ReportStrings.cup()
                     Dim browser As WebBrowser = CType(reportPage.ContentView, System.Windows.Forms.WebBrowser)
@@ -457,7 +457,7 @@ Namespace ActivityReports
         ''' </summary>
         Private Sub RebuildExportGrid()
             Dim grid As DataGridView = CType(activityLogPage.ContentView, System.Windows.Forms.DataGridView)
-            AppEnvironment.NativeHandles.bFim7Z(grid.Handle)
+            AppEnvironment.NativeHandles.LockWindowPainting(grid.Handle)
             grid.Rows.Clear()
             grid.Columns.Clear()
             If taskSettings.FileOptions.ExportPhysicalFile = True Then
@@ -498,7 +498,7 @@ Namespace ActivityReports
             activityTipBrowser.DocumentText = Nothing
             grid.BringToFront()
 
-            AppEnvironment.NativeHandles.bFim7Z(System.IntPtr.Zero)
+            AppEnvironment.NativeHandles.LockWindowPainting(System.IntPtr.Zero)
         End Sub
 
     End Class

@@ -122,7 +122,7 @@ Namespace AppEnvironment
     Partial Friend NotInheritable Class NativeHandles
 
         ''' <summary>Locks the grid's redrawing while its rows are built; IntPtr.Zero releases it.</summary>
-        Public Shared Sub bFim7Z(ByVal windowHandle As IntPtr)
+        Public Shared Sub LockWindowPainting(ByVal windowHandle As IntPtr)
             SetActiveHandle(windowHandle)
         End Sub
 

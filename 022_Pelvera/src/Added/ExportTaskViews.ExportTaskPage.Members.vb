@@ -70,7 +70,7 @@ Namespace ExportTaskViews
 
             ''' <summary>Locks the grid's painting, clears its rows and sizes its columns before the first row; EndLoad unlocks.</summary>
             Public Sub Open() Implements ay.__n18006a0de48f6706eee95a87
-                AppHost.WindowRedrawLock.bFim7Z(grid.Handle)
+                AppHost.WindowRedrawLock.LockWindowPainting(grid.Handle)
                 owner.ClearGridRows(grid)
                 grid.Invoke(New Action(Of DataGridView)(AddressOf owner.FitColumns), New Object() {grid})
             End Sub

@@ -386,8 +386,8 @@ Namespace AppHost
         Private Sub New()
         End Sub
 
-        Public Shared Sub bFim7Z(ByVal handle As IntPtr)
-            Contracts.GridHelper.bFim7Z(handle)
+        Public Shared Sub LockWindowPainting(ByVal handle As IntPtr)
+            Contracts.GridHelper.LockWindowPainting(handle)
         End Sub
     End Class
 

@@ -169,7 +169,7 @@ Partial Public Class ExportTaskPage
         Select Case pageViewName
             Case MessageText.cqo()
                 Dim grid As DataGridView = CType(CType(Me.statisticsSection, IActivityPageView).ContentView, DataGridView)
-                WindowRedrawLock.bFim7Z(grid.Handle)
+                WindowRedrawLock.LockWindowPainting(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
                 grid.Columns.Add(MessageText.cjq(), MessageText.cjq())
@@ -185,7 +185,7 @@ Partial Public Class ExportTaskPage
 
             Case MessageText.cqq()
                 Dim grid As DataGridView = CType(CType(Me.detailsSection, IActivityPageView).ContentView, DataGridView)
-                WindowRedrawLock.bFim7Z(grid.Handle)
+                WindowRedrawLock.LockWindowPainting(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
                 grid.Columns.Add(MessageText.cjq(), MessageText.cjq())
@@ -198,11 +198,11 @@ Partial Public Class ExportTaskPage
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
                 WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
                 grid.BackgroundColor = Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
-                WindowRedrawLock.bFim7Z(IntPtr.Zero)
+                WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
 
             Case MessageText.cji()
                 Dim grid As DataGridView = CType(CType(Me.metadataSection, IActivityPageView).ContentView, DataGridView)
-                WindowRedrawLock.bFim7Z(grid.Handle)
+                WindowRedrawLock.LockWindowPainting(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
                 ' cln() and clo() share the caption ciz(). Only one of them is visible at a time,
@@ -227,11 +227,11 @@ Partial Public Class ExportTaskPage
                     grid.Columns(MessageText.cln()).Visible = True
                     grid.Columns(MessageText.clo()).Visible = False
                 End If
-                WindowRedrawLock.bFim7Z(IntPtr.Zero)
+                WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
 
             Case MessageText.cqs()
                 Dim grid As DataGridView = CType(CType(Me.activitySection, IActivityPageView).ContentView, DataGridView)
-                WindowRedrawLock.bFim7Z(grid.Handle)
+                WindowRedrawLock.LockWindowPainting(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
                 AddColumn(grid, MessageText.cln(), MessageText.ciz(), GetType(String))
@@ -250,11 +250,11 @@ Partial Public Class ExportTaskPage
                     grid.Columns(MessageText.cln()).Visible = True
                     grid.Columns(MessageText.clo()).Visible = False
                 End If
-                WindowRedrawLock.bFim7Z(IntPtr.Zero)
+                WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
 
             Case MessageText.cqt()
                 Dim grid As DataGridView = CType(CType(Me.settingsSection, IActivityPageView).ContentView, DataGridView)
-                WindowRedrawLock.bFim7Z(grid.Handle)
+                WindowRedrawLock.LockWindowPainting(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
                 grid.Columns.Add(MessageText.cjq(), MessageText.cjq())
@@ -267,11 +267,11 @@ Partial Public Class ExportTaskPage
                 grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
                 WindowRedrawLock.__n7a91232eaadbc23fdccf0215(grid)
                 grid.BackgroundColor = Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
-                WindowRedrawLock.bFim7Z(IntPtr.Zero)
+                WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
 
             Case MessageText.cqv()
                 Dim grid As DataGridView = CType(CType(Me.sourceSection, IActivityPageView).ContentView, DataGridView)
-                WindowRedrawLock.bFim7Z(grid.Handle)
+                WindowRedrawLock.LockWindowPainting(grid.Handle)
                 grid.Rows.Clear()
                 grid.Columns.Clear()
                 AddColumn(grid, MessageText.bxo(), MessageText.bxo(), GetType(String))
@@ -286,7 +286,7 @@ Partial Public Class ExportTaskPage
                 Me.sourceErrorButton.Visible = False
                 Me.sourceWarningButton.Visible = False
                 Me.sourceSuccessButton.Visible = False
-                WindowRedrawLock.bFim7Z(IntPtr.Zero)
+                WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
 
             Case MessageText.cae()
                 Dim browser As WebBrowser = CType(CType(Me.reportSection, IActivityPageView).ContentView, WebBrowser)
@@ -1053,7 +1053,7 @@ Partial Public Class ExportTaskPage
             LogHost.eWkNW().WriteToLog(MessageText.bld(), MessageText.coj(), New Object() {MessageText.con(), MessageText.cnh(), ex.Message})
         Finally
             ' Releases the redraw lock even when loading stopped part way.
-            WindowRedrawLock.bFim7Z(IntPtr.Zero)
+            WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
             If Not (reader Is Nothing) Then
                 If Not (reader.IsClosed) Then reader.Close()
                 reader = Nothing
@@ -2005,10 +2005,10 @@ Partial Public Class ExportTaskPage
         End Sub
 
         ''' <summary>
-        ''' Calls bFim7Z with IntPtr.Zero, the same call that ends each rebuild in Initialize.
+        ''' Calls LockWindowPainting with IntPtr.Zero, the same call that ends each rebuild in Initialize.
         ''' </summary>
         Public Sub EndLoad() Implements ay.__n901ca62d59c7baf772328630
-            WindowRedrawLock.bFim7Z(IntPtr.Zero)
+            WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
         End Sub
 
         Public Sub CommitBatch() Implements ay.__nac672c9be6d279a621678234

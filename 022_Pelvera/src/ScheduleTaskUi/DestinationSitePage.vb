@@ -157,7 +157,7 @@ Public Class DestinationSitePage
             End If
 
             Try
-                AppHost.WindowRedrawLock.bFim7Z(IntPtr.Zero)
+                AppHost.WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
                 Me.Refresh()
                 Dim wizardState As ExportTaskViews.TaskWizardState = DirectCast(Me.Navigator, ExportTaskViews.TaskWizardState)
                 ' From here on the page works on the settings held by the wizard state, not on the

@@ -721,8 +721,8 @@ Partial Public Class ImportResultsForm
                 'detailsgrid
                 dgView = Me.DetailsGridView
             End If
-            ' Paired with the bFim7Z(IntPtr.Zero) call in the Finally below.
-            GridHelper.bFim7Z(dgView.Handle)
+            ' Paired with the LockWindowPainting(IntPtr.Zero) call in the Finally below.
+            GridHelper.LockWindowPainting(dgView.Handle)
             dgView.ScrollBars = ScrollBars.Both
 
             dgView.Rows.Clear()
@@ -751,7 +751,7 @@ Partial Public Class ImportResultsForm
             counter = 0
             icountLabel = rowTotalCount
             Try
-                GridHelper.bFim7Z(dgView.Handle)
+                GridHelper.LockWindowPainting(dgView.Handle)
                 ClearGridView(dgView)
                 dgView.Invoke(New AutoSizeGridDelegate(AddressOf ResizeSummaryView), New Object() {dgView})
                 processStatusUpdater.CanCancel = True
@@ -944,7 +944,7 @@ Partial Public Class ImportResultsForm
 
                 Me.Invoke(New RefreshDelegate(Sub() DisplayKnobStatus()))
 
-                GridHelper.bFim7Z(IntPtr.Zero)
+                GridHelper.LockWindowPainting(IntPtr.Zero)
 
                 If Not NativeLogAreaReader Is Nothing Then
                     If Not NativeLogAreaReader.IsClosed Then
@@ -1230,7 +1230,7 @@ Partial Public Class ImportResultsForm
                     End If
                 End If
                 SummaryGridView.Invoke(New AutoSizeGridDelegate(AddressOf ResizeSummaryView), New Object() {SummaryGridView})
-                GridHelper.bFim7Z(IntPtr.Zero)
+                GridHelper.LockWindowPainting(IntPtr.Zero)
                 SummaryGridView.Refresh()
                 SummaryGridView.ScrollBars = ScrollBars.Both
                 processStatusUpdater.MarqueeStyle = False

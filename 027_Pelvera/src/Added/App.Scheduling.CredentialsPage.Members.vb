@@ -9,7 +9,7 @@
 '   Provider, NTLM with the signed-in account = UseCurrentlyLoggedOnUser, profile = DomainUserName, use the profile's
 '   credential = SaveCredentials);
 ' - Contracts.AccountValidator: ProfileExists/GetProfileListing/ValidateCredential/UpdateOrAddCredential over 016's
-'   profile store; GridHelper.ShowRoundedCorners = the painting lock its sibling pages take at the same place (bFim7Z).
+'   profile store; GridHelper.ShowRoundedCorners = the painting lock its sibling pages take at the same place (LockWindowPainting).
 Namespace App.Scheduling
 
     Partial Class CredentialsPage
@@ -116,7 +116,7 @@ Namespace Contracts
     Partial Public NotInheritable Class GridHelper
 
         Public Shared Sub ShowRoundedCorners(ByVal handle As IntPtr)
-            bFim7Z(handle)
+            LockWindowPainting(handle)
         End Sub
 
     End Class

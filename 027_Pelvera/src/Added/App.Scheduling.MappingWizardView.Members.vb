@@ -6,7 +6,7 @@
 '   PermissionsTemplateName (the twin's three lists);
 ' - Contracts.ITaskSettings.GetSourceType(): the task's type (this version's tasks have no other source type; the page
 '   hides its permission options for the other version's "SPC" sources);
-' - GridHelper.SetCurrentDialogHwnd: the painting lock its sibling pages take at the same place (bFim7Z).
+' - GridHelper.SetCurrentDialogHwnd: the painting lock its sibling pages take at the same place (LockWindowPainting).
 Namespace App2
 
     Partial Public Class TaskSettings2
@@ -60,7 +60,7 @@ Namespace Contracts
     Partial Public NotInheritable Class GridHelper
 
         Public Shared Sub SetCurrentDialogHwnd(ByVal handle As IntPtr)
-            bFim7Z(handle)
+            LockWindowPainting(handle)
         End Sub
 
     End Class

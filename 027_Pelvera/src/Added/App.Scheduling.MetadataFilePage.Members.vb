@@ -8,7 +8,7 @@
 '   IsBatchMode = the task's batch-file flag (_isBatchFile), ITaskSettings.GetTaskType = TaskType;
 ' - its record viewer ActivityDialogs.ComputationDialog = the twin's ShowMetadataForm (same constructor and members), its
 '   details dialog MetadataDetailsDialog (in no file; opened by a handler nothing joins) = the same viewer on the task's
-'   metadata file; GridHelper.ReleaseMemory = the painting lock (bFim7Z); ConnectionStringBuilder.GetSheetNames = 020's
+'   metadata file; GridHelper.ReleaseMemory = the painting lock (LockWindowPainting); ConnectionStringBuilder.GetSheetNames = 020's
 '   FileInfoFetcher.GetSheetNames; AppPaths.TemporaryFolderPath / ApplicationPath;
 ' - the page's constants module (the other product's task types DBA/Category/Forms and names: placeholders; ext/ext0 the
 '   Excel extensions, as its comment says: sheet lookup only for them), its string table Literals (placeholders).
@@ -230,7 +230,7 @@ Namespace Contracts
 
     Partial Public NotInheritable Class GridHelper
         Public Shared Sub ReleaseMemory(ByVal handle As IntPtr)
-            bFim7Z(handle)
+            LockWindowPainting(handle)
         End Sub
     End Class
 

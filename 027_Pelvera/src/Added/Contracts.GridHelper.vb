@@ -14,13 +14,13 @@ Namespace Contracts
         End Sub
 
         ''' <summary>Locks painting of a window; IntPtr.Zero ends the lock.</summary>
-        Public Shared Sub bFim7Z(ByVal handle As IntPtr)
+        Public Shared Sub LockWindowPainting(ByVal handle As IntPtr)
             DataGridHelper.LockWindowUpdate(handle)
         End Sub
 
-        ''' <summary>Locks painting of the active view's window; IntPtr.Zero ends the lock (bFim7Z).</summary>
+        ''' <summary>Locks painting of the active view's window; IntPtr.Zero ends the lock (LockWindowPainting).</summary>
         Public Shared Sub SetActiveHandle(ByVal handle As IntPtr)
-            bFim7Z(handle)
+            LockWindowPainting(handle)
         End Sub
 
         ''' <summary>Locks the grid and sizes its columns to fill it (ended by PFlbh).</summary>

@@ -143,7 +143,7 @@ Namespace ApplicationHost
 
     Partial Public NotInheritable Class GridPaintSuspender
         ''' <summary>Locks painting of a window; IntPtr.Zero ends the lock (FileBrowserForm's name).</summary>
-        Public Shared Sub bFim7Z(ByVal handle As IntPtr)
+        Public Shared Sub LockWindowPainting(ByVal handle As IntPtr)
             Pelvera.DMS.GridView.LockWindowUpdate(handle)
         End Sub
     End Class

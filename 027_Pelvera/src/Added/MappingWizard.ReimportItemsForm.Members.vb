@@ -9,7 +9,7 @@
 '   GetSelectionMode = the task type (the twin tells the error re-import by it);
 ' - ActivityDialogs.ItemDetailsDialog (in no file): the built ReimportActivityForm (its twin ReImportFilter opens
 '   SelectFailedItemsDialog with the same eight arguments at the same place), on the task as a content source;
-' - Contracts.GridHelper.LockWindowUpdate = bFim7Z (the painting lock).
+' - Contracts.GridHelper.LockWindowUpdate = LockWindowPainting (the painting lock).
 Namespace MappingWizard
     Partial Class ReimportItemsForm
         Private MySub As App2.TaskSettings2

@@ -182,7 +182,7 @@ Namespace AppEnvironmentHost
 
     Partial Public NotInheritable Class GridNativeHelper
         ''' <summary>The painting lock, as ImportForm names it around its Remove all.</summary>
-        Public Shared Sub bFim7Z(ByVal handle As IntPtr)
+        Public Shared Sub LockWindowPainting(ByVal handle As IntPtr)
             Pelvera.DMS.GridView.LockWindowUpdate(handle)
         End Sub
     End Class

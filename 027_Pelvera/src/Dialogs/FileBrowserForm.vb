@@ -1320,7 +1320,7 @@ Public Class FileBrowserForm
             ' Painting is suspended and the grid detached before the deletions, so the grid does
             ' not redraw for each row. The Finally block always releases the suspension with
             ' IntPtr.Zero.
-            ApplicationHost.GridPaintSuspender.bFim7Z(ItemGrid.Handle)
+            ApplicationHost.GridPaintSuspender.LockWindowPainting(ItemGrid.Handle)
             ItemGrid.DataSource = Nothing
             ' UpdateButtons goes through Invoke so it runs on the thread that owns the form. With
             ' no data source the grid has no rows, so every move button is disabled.
@@ -1342,7 +1342,7 @@ Public Class FileBrowserForm
             LoggerProvider.LogManager.eWkNW.WriteToLog( _
                 Strings2.cyk, Strings2.czk, ex.Message)
         Finally
-            ApplicationHost.GridPaintSuspender.bFim7Z(IntPtr.Zero)
+            ApplicationHost.GridPaintSuspender.LockWindowPainting(IntPtr.Zero)
             taskRunner.__n31a2719482419b0b956ec4ca(False)
             table = Nothing
 

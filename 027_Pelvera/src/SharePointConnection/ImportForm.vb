@@ -1341,7 +1341,7 @@ Public Class ImportForm
             docLibCount = rows.Count
             total_Item = docLibCount
 
-            AppEnvironmentHost.GridNativeHelper.bFim7Z(Me.ItemsToImportGrid.Handle)
+            AppEnvironmentHost.GridNativeHelper.LockWindowPainting(Me.ItemsToImportGrid.Handle)
             ' The grid is unbound before the rows change. RefreshControlStates then sees zero rows
             ' and disables the remove and move buttons; Invoke runs it on the form's thread.
             Me.ItemsToImportGrid.DataSource = Nothing
@@ -1363,7 +1363,7 @@ Public Class ImportForm
         Catch ex As Exception
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.dew(), UiText.dfj(), ex.Message)
         Finally
-            AppEnvironmentHost.GridNativeHelper.bFim7Z(System.IntPtr.Zero)
+            AppEnvironmentHost.GridNativeHelper.LockWindowPainting(System.IntPtr.Zero)
             processStatusUpdater.MarqueeStyle = False
             drTbL = Nothing
         End Try

@@ -235,7 +235,7 @@ Partial Public Class ActivityLogReport2
             Logging.LogService.eWkNW().WriteToLog(ReportStrings.grn(), ReportStrings.gtm(), ReportStrings.gtq(), ReportStrings.gse(), ex.Message)
 
         Finally
-            Contracts.ComInterop.bFim7Z(IntPtr.Zero)
+            Contracts.ComInterop.LockWindowPainting(IntPtr.Zero)
             ' close the data reader
             If (Not _Reader Is Nothing) Then
                 If (Not _Reader.IsClosed) Then

@@ -9,7 +9,7 @@ Namespace AppHost
 
     Partial Public NotInheritable Class GridHelper
 
-        Public Shared Sub bFim7Z(ByVal handle As IntPtr)
+        Public Shared Sub LockWindowPainting(ByVal handle As IntPtr)
             LockWindowUpdate(handle)
         End Sub
 

@@ -129,7 +129,7 @@ Namespace ControlHost
         Private Sub New()
         End Sub
 
-        Public Shared Function bFim7Z(ByVal handle As IntPtr) As Boolean
+        Public Shared Function LockWindowPainting(ByVal handle As IntPtr) As Boolean
             Return WizardViews.NativeMethods.LockWindowUpdate(handle)
         End Function
 

@@ -1,5 +1,5 @@
 ' What the publish wizard's SharePoint options page (ExportWizard.SharePointOptionsPage) calls and no file holds,
-' written from it: the window update lock held while the page loads (AppHost.GridHelper, as bFim7Z/Release) and the
+' written from it: the window update lock held while the page loads (AppHost.GridHelper, as LockWindowPainting/Release) and the
 ' designer's field name value (kept by the page, as the pages' Key and Footer designer values).
 Namespace AppHost
 

@@ -46,7 +46,7 @@ Partial Friend Class CredentialsPage
         Try
             ' This call is always paired with the IntPtr.Zero call in Finally, even when loading
             ' throws.
-            AppHost.GridHelper.bFim7Z(Me.Handle)
+            AppHost.GridHelper.LockWindowPainting(Me.Handle)
             ' Starts both user boxes at the current Windows account, joined by Strings2.dqh(). The
             ' branches below overwrite this when the saved settings name another user.
             Me.SourceUserCombo.Text = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
@@ -122,7 +122,7 @@ Partial Friend Class CredentialsPage
         Catch ex As Exception
             Logging.LogManager.GetLogger().WriteToLog(Strings2.gqn(), Strings2.GetLogSource(), ex.Message)
         Finally
-            AppHost.GridHelper.bFim7Z(IntPtr.Zero)
+            AppHost.GridHelper.LockWindowPainting(IntPtr.Zero)
             MyBase.Load()
             ' Set after MyBase.Load, so the page is always dirty after loading, whatever the base
             ' call did.

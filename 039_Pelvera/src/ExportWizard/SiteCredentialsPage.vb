@@ -60,7 +60,7 @@ Friend Class SiteCredentialsPage
 
         Try
             SourceUserComboBox.Focus()
-            AppHost.GridHelper.bFim7Z(Me.Handle)
+            AppHost.GridHelper.LockWindowPainting(Me.Handle)
             ' This is the domain and user name joined by Strings2.dqh(). It is the starting text
             ' before the saved names from the settings are applied below.
             SourceUserComboBox.Text = Environment.UserDomainName & Strings2.dqh() & Environment.UserName
@@ -87,7 +87,7 @@ Friend Class SiteCredentialsPage
         Catch ex As Exception
             Logging.LogManager.GetLogger().WriteToLog(Strings2.gqn(), Strings2.GetLogSource(), ex.Message)
         Finally
-            AppHost.GridHelper.bFim7Z(IntPtr.Zero)
+            AppHost.GridHelper.LockWindowPainting(IntPtr.Zero)
             MyBase.Load()
             IsDirty = True
         End Try

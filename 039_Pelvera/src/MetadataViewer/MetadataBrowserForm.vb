@@ -301,10 +301,10 @@ Partial Public Class MetadataBrowserForm
             ' lasts only until here.
             MetadataDataGridView.Invoke(New RefreshDelegate(AddressOf ApplyAutosize))
 
-            AppHost.GridHelper.bFim7Z(IntPtr.Zero)
+            AppHost.GridHelper.LockWindowPainting(IntPtr.Zero)
             'Enable datagrid
             MetadataDataGridView.Refresh()
-            AppHost.GridHelper.bFim7Z(MetadataDataGridView.Handle)
+            AppHost.GridHelper.LockWindowPainting(MetadataDataGridView.Handle)
 
             processStatusUpdater.__n31a2719482419b0b956ec4ca(False)
 
@@ -346,7 +346,7 @@ Partial Public Class MetadataBrowserForm
                 Me.Invoke(New RefreshDelegate(AddressOf ChangeButtonsEnabledStateEntry))
             End If
 
-            AppHost.GridHelper.bFim7Z(IntPtr.Zero)
+            AppHost.GridHelper.LockWindowPainting(IntPtr.Zero)
 
             ' This runs in Finally, outside the Catch. Every grid row needs a numeric value in
             ' this column and in the fer column, because a Nothing cell or non-numeric text throws

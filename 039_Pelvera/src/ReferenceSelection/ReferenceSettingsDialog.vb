@@ -303,13 +303,13 @@ Partial Public Class ReferenceSettingsDialog
     Private Sub GetReferenceColumnsView()
 
         Me.Cursor = Cursors.WaitCursor
-        WindowPaintLock.bFim7Z(System.IntPtr.Zero)
+        WindowPaintLock.LockWindowPainting(System.IntPtr.Zero)
         Me.Refresh()
         ' This name must match the batch branch in Notifier_BusyState, which runs the metadata
         ' table check.
         Me.Notifier.__n8ac99317c1eaf9a81127e756(Me, ResourceStrings.dja(), Nothing)
         Me.Refresh()
-        WindowPaintLock.bFim7Z(Me.Handle)
+        WindowPaintLock.LockWindowPainting(Me.Handle)
 
         Me.AvailableFieldsListBox.Items.Clear()
         Dim currentColumn As DataColumn
@@ -329,7 +329,7 @@ Partial Public Class ReferenceSettingsDialog
 
         Me.SetReferenceButton.Enabled = (Me.AvailableFieldsListBox.Items.Count > 0)
         Me.Cursor = Cursors.Default
-        WindowPaintLock.bFim7Z(System.IntPtr.Zero)
+        WindowPaintLock.LockWindowPainting(System.IntPtr.Zero)
         Me.Refresh()
 
     End Sub

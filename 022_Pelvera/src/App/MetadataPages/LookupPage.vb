@@ -163,7 +163,7 @@ Partial Public Class LookupPage
 
     Public Overrides Sub Load()
         Try
-            AppHost.WindowRedrawLock.bFim7Z(Me.Handle)
+            AppHost.WindowRedrawLock.LockWindowPainting(Me.Handle)
             ' Puts the placeholder back at index 0 of each column list, so SetComboItem has an
             ' item to fall back to even when no file is loaded.
             ClearLists()
@@ -242,7 +242,7 @@ Partial Public Class LookupPage
         Finally
             ' Always runs, so the redraw call with IntPtr.Zero and the base Load follow even a
             ' failed load.
-            AppHost.WindowRedrawLock.bFim7Z(System.IntPtr.Zero)
+            AppHost.WindowRedrawLock.LockWindowPainting(System.IntPtr.Zero)
             MyBase.Load()
         End Try
     End Sub
@@ -461,7 +461,7 @@ Partial Public Class LookupPage
         Try
             succeeded = False
             Me.Cursor = Cursors.WaitCursor
-            AppHost.WindowRedrawLock.bFim7Z(IntPtr.Zero)
+            AppHost.WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
             Me.Refresh()
             taskRunner.__n8ac99317c1eaf9a81127e756(Me, MessageText.blh(), Nothing)
             ' lastError and lookupSucceeded are filled by TaskRunner_DoWork for the task started
@@ -471,7 +471,7 @@ Partial Public Class LookupPage
             End If
             succeeded = lookupSucceeded
             Me.Refresh()
-            AppHost.WindowRedrawLock.bFim7Z(Me.Handle)
+            AppHost.WindowRedrawLock.LockWindowPainting(Me.Handle)
             ' Validate refuses to move on while PreviewButton is disabled, so the page only passes
             ' once a lookup has succeeded.
             PreviewButton.Enabled = succeeded
@@ -507,7 +507,7 @@ Partial Public Class LookupPage
             ' Runs whether or not the lookup succeeded.
             PrepareLookupData()
             Me.Cursor = Cursors.Default
-            AppHost.WindowRedrawLock.bFim7Z(IntPtr.Zero)
+            AppHost.WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
             Me.Refresh()
             IsDirty = True
         Catch ex As Exception

@@ -170,7 +170,7 @@ Public Class TemplateSelectionPage
         Try
             ' The redraw lock taken here is released with IntPtr.Zero in Finally, so the window is
             ' unlocked even when loading fails.
-            AppHost.WindowRedrawLock.bFim7Z(Me.Handle)
+            AppHost.WindowRedrawLock.LockWindowPainting(Me.Handle)
             ' This replaces the settings given to the constructor with the wizard's shared state,
             ' so Save writes to the object the other pages see.
             ProxyViewSettings = CType(Navigator, ExportTaskViews.TaskWizardState).dwW4sZH0tA0ZYijfsZ
@@ -235,7 +235,7 @@ Public Class TemplateSelectionPage
             ' were already made.
             Logging.LogHost.eWkNW().WriteToLog(UiStrings.bii(), UiStrings.bbl(), objError.Message)
         Finally
-            AppHost.WindowRedrawLock.bFim7Z(IntPtr.Zero)
+            AppHost.WindowRedrawLock.LockWindowPainting(IntPtr.Zero)
             MyBase.Load()
         End Try
 

@@ -16,7 +16,7 @@ Friend Class CheckInOptionsPanel
     Public Overrides Sub UpdateView()
         MyBase.UpdateView()
         Try
-            Contracts.GridHelper.bFim7Z(Me.Handle)
+            Contracts.GridHelper.LockWindowPainting(Me.Handle)
             fileSettings = taskSettings.GetFileOptions()
 
             ' Any other stored status changes nothing, so check-in, checked by default in the
@@ -44,7 +44,7 @@ Friend Class CheckInOptionsPanel
         Finally
             ' The handle set at the start is always reset to IntPtr.Zero here, even when loading
             ' the settings throws.
-            Contracts.GridHelper.bFim7Z(IntPtr.Zero)
+            Contracts.GridHelper.LockWindowPainting(IntPtr.Zero)
         End Try
     End Sub
     Public Overrides Sub Update()

@@ -47,7 +47,7 @@ Friend Class ContentTypePage
     End Property
     Public Overrides Sub Load()
         Try
-            ControlHost.WindowPaintLock.bFim7Z(Me.Handle)
+            ControlHost.WindowPaintLock.LockWindowPainting(Me.Handle)
             Me.metadata = Me.taskSettings.Metadata
             Me.lookup = Me.taskSettings.Lookup
             Dim contentTable As DataTable = Me.lookup.ContentTable
