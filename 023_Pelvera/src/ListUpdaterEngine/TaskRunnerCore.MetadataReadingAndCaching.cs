@@ -403,10 +403,10 @@ namespace ListUpdaterEngine
                         }
                     }
 
-                    // rj is applied only when RkN6QZ exists and its check returns true.
-                    if (RkN6QZ != null && RkN6QZ.__ncf41e033f3c781e2bc94b62d())
+                    // rj is applied only when _referenceField exists and its check returns true.
+                    if (_referenceField != null && _referenceField.__ncf41e033f3c781e2bc94b62d())
                     {
-                        gs.rj(RkN6QZ);
+                        gs.rj(_referenceField);
                     }
                 }
             }

@@ -720,38 +720,38 @@ namespace ListUpdaterEngine
                                     LDJZb();
 
                                     // CreateNew needs no reference field, so the lookup by gw is
-                                    // skipped. RkN6QZ is also kept when it already matches gw, to
+                                    // skipped. _referenceField is also kept when it already matches gw, to
                                     // avoid walking the field collection again.
                                     if (gz != ItemActionOptions.CreateNew)
                                     {
-                                        if (RkN6QZ == null || string.Compare(gw, RkN6QZ.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0)
+                                        if (_referenceField == null || string.Compare(gw, _referenceField.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0)
                                         {
                                             // In this case the reference option is switched off on
                                             // the shared settings object gn, so every later row in
                                             // the batch runs without it.
-                                            if (RkN6QZ != null && RkN6QZ.d6vDpZ() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
+                                            if (_referenceField != null && _referenceField.d6vDpZ() == b.y.adw() && string.Compare(gw, b.y.aae(), true, CultureInfo.InvariantCulture) == 0)
                                             {
                                                 ErrorLog.ActiveErrorLogWriter.WriteToLog(b.y.zb(), b.y.aqf(), b.y.arj());
                                                 gn.Metadata.ReferenceOption = false;
                                             }
                                             else
                                             {
-                                                RkN6QZ = kt(gw);
+                                                _referenceField = kt(gw);
                                             }
                                         }
                                     }
                                 }
 
-                                if (RkN6QZ != null)
+                                if (_referenceField != null)
                                 {
                                     // gw and gy are taken from the field that was found, so later
                                     // rows compare against its real name and not the spelling from
                                     // the file.
-                                    gw = RkN6QZ.ytPx1Z();
-                                    gy = RkN6QZ.d6vDpZ();
-                                    if (RkN6QZ.__ncf41e033f3c781e2bc94b62d())
+                                    gw = _referenceField.ytPx1Z();
+                                    gy = _referenceField.d6vDpZ();
+                                    if (_referenceField.__ncf41e033f3c781e2bc94b62d())
                                     {
-                                        RkN6QZ.__n35d335074b2cd36341ea26db(ft);
+                                        _referenceField.__n35d335074b2cd36341ea26db(ft);
                                     }
                                 }
                                 else
@@ -947,24 +947,24 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Picks the field to match on. A result of 1 from the list call selects the adw field.
-        /// Otherwise К is tried first, then aqd. RkN6QZ is null when nothing is found or the lookup
+        /// Otherwise К is tried first, then aqd. _referenceField is null when nothing is found or the lookup
         /// throws.
         /// </summary>
         private void LDJZb()
         {
             try
             {
-                RkN6QZ = null;
+                _referenceField = null;
                 if (gr.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    RkN6QZ = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.adw());
+                    _referenceField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.adw());
                 }
                 else
                 {
-                    RkN6QZ = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.К());
-                    if (RkN6QZ == null)
+                    _referenceField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.К());
+                    if (_referenceField == null)
                     {
-                        RkN6QZ = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.aqd());
+                        _referenceField = gr.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(b.y.aqd());
                     }
                 }
             }

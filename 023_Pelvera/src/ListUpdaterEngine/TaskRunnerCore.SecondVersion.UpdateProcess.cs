@@ -496,14 +496,14 @@ namespace ListUpdaterEngine
                                             // match, it is looked up again by name through hu.
                                             if ((gx != ItemActionOptions.CreateNew))
                                             {
-                                                if ((RkN6QZ == null || string.Compare(gu, RkN6QZ.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0))
+                                                if ((_referenceField == null || string.Compare(gu, _referenceField.ytPx1Z(), true, CultureInfo.InvariantCulture) != 0))
                                                 {
                                                     // When the default key is "Reference" but the
                                                     // reference column name is just the placeholder
                                                     // "reference column", reference matching is turned
                                                     // off for the rest of the run instead of looking the
                                                     // column up.
-                                                    if ((RkN6QZ != null && RkN6QZ.d6vDpZ() == "Reference" && string.Compare(gu, "reference column", true, CultureInfo.InvariantCulture) == 0))
+                                                    if ((_referenceField != null && _referenceField.d6vDpZ() == "Reference" && string.Compare(gu, "reference column", true, CultureInfo.InvariantCulture) == 0))
                                                     {
                                                         Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(
                                                         a.y.xz(), 
@@ -513,7 +513,7 @@ namespace ListUpdaterEngine
                                                     }
                                                     else
                                                     {
-                                                        RkN6QZ = hu(gu);
+                                                        _referenceField = hu(gu);
                                                     }
                                                 }
                                             }
@@ -523,13 +523,13 @@ namespace ListUpdaterEngine
                                         // loop moves to the next row. previousSiteUrl is not
                                         // updated here, so the next row tries to open the site
                                         // again.
-                                        if ((RkN6QZ != null))
+                                        if ((_referenceField != null))
                                         {
-                                            gu = RkN6QZ.ytPx1Z();
-                                            gw = RkN6QZ.d6vDpZ();
-                                            if ((RkN6QZ.__ncf41e033f3c781e2bc94b62d()))
+                                            gu = _referenceField.ytPx1Z();
+                                            gw = _referenceField.d6vDpZ();
+                                            if ((_referenceField.__ncf41e033f3c781e2bc94b62d()))
                                             {
-                                                RkN6QZ.__n35d335074b2cd36341ea26db(cn);
+                                                _referenceField.__n35d335074b2cd36341ea26db(cn);
                                             }
                                         }
                                         else
@@ -738,17 +738,17 @@ namespace ListUpdaterEngine
         {
             try
             {
-                RkN6QZ = null;
+                _referenceField = null;
                 if (gp.__n44743630dc4ac83e8f128480() == 1)
                 {
-                    RkN6QZ = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415("Reference"); 
+                    _referenceField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415("Reference"); 
                 }
                 else
                 {
-                    RkN6QZ = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.tv());
-                    if ((RkN6QZ == null))
+                    _referenceField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.tv());
+                    if ((_referenceField == null))
                     {
-                        RkN6QZ = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.adf());
+                        _referenceField = gp.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(a.y.adf());
                     }
                 }
             }
@@ -938,7 +938,7 @@ namespace ListUpdaterEngine
                     else
                     {
                         objectType = Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.Unknown;        
-                        String fieldValue = hv(RkN6QZ,gv);                    
+                        String fieldValue = hv(_referenceField,gv);                    
                         result = folder.vcnxQZ(fieldValue, ref objectType, Pelvera.SharePoint.Remoting.SPViewScope.Default);
                     }
                     

@@ -406,10 +406,10 @@ namespace ListUpdaterEngine
                                item.BYp5WZ(), fq.__na125081a0ea7a5c88b26f709(), ex.Message);
                         }
                     // After all items are handled, the collected results are passed to the
-                    // processor, but only when RkN6QZ reports it has any.
-                    if (RkN6QZ != null && RkN6QZ.__ncf41e033f3c781e2bc94b62d())
+                    // processor, but only when _referenceField reports it has any.
+                    if (_referenceField != null && _referenceField.__ncf41e033f3c781e2bc94b62d())
                     {
-                        fp.cr(RkN6QZ);
+                        fp.cr(_referenceField);
                     }
 
                 }
