@@ -601,8 +601,8 @@ namespace ListUpdaterEngine
 
                     case ContentTypeOptions.UseTemplateProperty:
                         // ku evaluates the u.ajf() template function against row fe and returns
-                        // extra detail in TEThVZ, which this overload does not report.
-                        string functionContentType = this.ku(u.ajf(), this.fe, false, out this.TEThVZ);
+                        // extra detail in _FunctionerrorMessage, which this overload does not report.
+                        string functionContentType = this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage);
                         this.rZnm3Z(functionContentType, ContentTypeSource.Function);
                         this.fd = this.dNslmZ(file, functionContentType);
                         break;
@@ -700,12 +700,12 @@ namespace ListUpdaterEngine
                             break;
 
                         case ContentTypeOptions.UseTemplateProperty:
-                            functionContentType = this.ku(u.ajf(), this.fe, false, out this.TEThVZ);
+                            functionContentType = this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage);
                             this.rZnm3Z(functionContentType, ContentTypeSource.Function);
                             this.fd = this.dNslmZ(item, functionContentType, isFolder);
-                            // Adds the template function's detail (TEThVZ) to the message using
+                            // Adds the template function's detail (_FunctionerrorMessage) to the message using
                             // the u.ajg() format. This also happens when dNslmZ succeeded.
-                            this.fd = string.Format(u.ajg(), this.fd, this.TEThVZ);
+                            this.fd = string.Format(u.ajg(), this.fd, this._FunctionerrorMessage);
                             break;
 
                         case ContentTypeOptions.LookupRowColumnValue:
@@ -770,8 +770,8 @@ namespace ListUpdaterEngine
                             break;
 
                         case ContentTypeOptions.UseTemplateProperty:
-                            this.fd = this.dNslmZ(item, this.ku(u.ajf(), this.fe, false, out this.TEThVZ), isFolder);
-                            this.fd = string.Format(u.ajg(), this.fd, this.TEThVZ);
+                            this.fd = this.dNslmZ(item, this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage), isFolder);
+                            this.fd = string.Format(u.ajg(), this.fd, this._FunctionerrorMessage);
                             break;
 
                         case ContentTypeOptions.LookupRowColumnValue:
@@ -841,10 +841,10 @@ namespace ListUpdaterEngine
                         break;
 
                     case ContentTypeOptions.UseTemplateProperty:
-                        functionContentType = this.ku(u.ajf(), this.fe, false, out this.TEThVZ);
+                        functionContentType = this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage);
                         this.rZnm3Z(functionContentType, ContentTypeSource.Function);
                         this.fd = this.dNslmZ(folder, functionContentType);
-                        this.fd = string.Format(u.ajg(), this.fd, this.TEThVZ);
+                        this.fd = string.Format(u.ajg(), this.fd, this._FunctionerrorMessage);
                         break;
 
                     case ContentTypeOptions.LookupRowColumnValue:

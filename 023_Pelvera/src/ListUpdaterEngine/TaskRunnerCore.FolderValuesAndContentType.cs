@@ -167,18 +167,18 @@ namespace ListUpdaterEngine
 
 								row[candidate.Source.ToString()].ToString().Trim();
 
-								// li reads the cell for this column and sets TEThVZ when reading
+								// li reads the cell for this column and sets _FunctionerrorMessage when reading
 								// fails; that error is added to the messages, and the value it
 								// returned is still converted.
-								sourceValue = li(column.ColumnName, row, out TEThVZ);
+								sourceValue = li(column.ColumnName, row, out _FunctionerrorMessage);
 
-								if (string.IsNullOrEmpty(TEThVZ))
+								if (string.IsNullOrEmpty(_FunctionerrorMessage))
 								{
 									break;
 								}
 								else
 								{
-									messages.Append(b.y.adx() + candidate.Destination + b.y.ady() + TEThVZ);
+									messages.Append(b.y.adx() + candidate.Destination + b.y.ady() + _FunctionerrorMessage);
 								}
 
 								break;

@@ -202,16 +202,16 @@ namespace ListUpdaterEngine
                             if (string.Equals(mapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 row[mapping.Source].ToString().Trim();
-                                sourceValue = li(column.ColumnName, row, out TEThVZ);
-                                if (string.IsNullOrEmpty(TEThVZ))
+                                sourceValue = li(column.ColumnName, row, out _FunctionerrorMessage);
+                                if (string.IsNullOrEmpty(_FunctionerrorMessage))
                                 {
                                     break;
                                 }
 
-                                // Only a non-empty TEThVZ from li adds the destination entry to
+                                // Only a non-empty _FunctionerrorMessage from li adds the destination entry to
                                 // values. Either way the loop stops at the first mapping whose
                                 // destination matches this column.
-                                values.Append(b.y.adx() + mapping.Destination + b.y.ady() + TEThVZ);
+                                values.Append(b.y.adx() + mapping.Destination + b.y.ady() + _FunctionerrorMessage);
                                 break;
                             }
 

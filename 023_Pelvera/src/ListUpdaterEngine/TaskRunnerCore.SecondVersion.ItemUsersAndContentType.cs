@@ -439,13 +439,13 @@ namespace ListUpdaterEngine
                             this.el = this.ApplyContentType(itemUpdate, this.gl.Metadata.FolderContentType, isFolder);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Function:
-                            contentTypeName = this.jy(this.gl.Metadata.FolderContentType, this.en, out this.TEThVZ);
+                            contentTypeName = this.jy(this.gl.Metadata.FolderContentType, this.en, out this._FunctionerrorMessage);
                             this.rZnm3Z(contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Function);
                             this.el = this.ApplyContentType(itemUpdate, contentTypeName, isFolder);
                             // For the Function option, the message is formatted together with the
-                            // function's extra output TEThVZ. As a result el is non-empty even
+                            // function's extra output _FunctionerrorMessage. As a result el is non-empty even
                             // when the apply succeeded, so the alternate path below can still run.
-                            this.el = string.Format(a.y.ajk(), this.el, this.TEThVZ);
+                            this.el = string.Format(a.y.ajk(), this.el, this._FunctionerrorMessage);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.LookupFile:
                             if (this.en != null)
@@ -516,8 +516,8 @@ namespace ListUpdaterEngine
                             this.el = this.ApplyContentType(itemUpdate, this.gl.Metadata.FileContentType, isFolder);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Function:
-                            this.el = this.ApplyContentType(itemUpdate, this.jy(this.gl.Metadata.FileContentType, this.en, out this.TEThVZ), isFolder);
-                            this.el = string.Format(a.y.ajk(), this.el, this.TEThVZ);
+                            this.el = this.ApplyContentType(itemUpdate, this.jy(this.gl.Metadata.FileContentType, this.en, out this._FunctionerrorMessage), isFolder);
+                            this.el = string.Format(a.y.ajk(), this.el, this._FunctionerrorMessage);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.LookupFile:
                             if (this.en != null)

@@ -169,7 +169,7 @@ namespace ListUpdaterEngine
                         processedFields.Add(field);
                         sourceValue = string.Empty;
                         // Only the first mapping whose destination matches is used, because every
-                        // path out of the if breaks. jy leaves any read problem in TEThVZ, and
+                        // path out of the if breaks. jy leaves any read problem in _FunctionerrorMessage, and
                         // that text is added to messages.
                         foreach (MappingColumns mapping in cz.ColumnMapping.Columns)
                         {
@@ -179,9 +179,9 @@ namespace ListUpdaterEngine
                                 // the source column is not in the row, and the catch below then
                                 // skips the whole field.
                                 row[mapping.Source].ToString().Trim();
-                                sourceValue = jy(column.ColumnName, row, out TEThVZ);
-                                if (string.IsNullOrEmpty(TEThVZ)) break;
-                                messages.Append(a.y.ajc() + mapping.Destination + a.y.ajd() + TEThVZ);
+                                sourceValue = jy(column.ColumnName, row, out _FunctionerrorMessage);
+                                if (string.IsNullOrEmpty(_FunctionerrorMessage)) break;
+                                messages.Append(a.y.ajc() + mapping.Destination + a.y.ajd() + _FunctionerrorMessage);
                                 break;
                             }
                         }

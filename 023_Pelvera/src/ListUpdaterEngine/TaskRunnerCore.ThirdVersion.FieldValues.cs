@@ -326,14 +326,14 @@ namespace ListUpdaterEngine
                             if (string.Equals(columnMapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 mapping = columnMapping;
-                                // ku reports a problem through this.TEThVZ. A non-empty message is
+                                // ku reports a problem through this._FunctionerrorMessage. A non-empty message is
                                 // added to messages, and the value it returned is still applied.
-                                value = this.ku(column.ColumnName, row, false, out this.TEThVZ);
-                                if (string.IsNullOrEmpty(this.TEThVZ))
+                                value = this.ku(column.ColumnName, row, false, out this._FunctionerrorMessage);
+                                if (string.IsNullOrEmpty(this._FunctionerrorMessage))
                                 {
                                     break;
                                 }
-                                messages.Append(u.ait() + columnMapping.Destination + u.aiu() + this.TEThVZ);
+                                messages.Append(u.ait() + columnMapping.Destination + u.aiu() + this._FunctionerrorMessage);
                                 break;
                             }
                         }

@@ -727,10 +727,10 @@ namespace ListUpdaterEngine {
                                 // plain retry with the same value happens.
                                 mapping = columnMapping;
                                 row[columnMapping.Source].ToString().Trim();
-                                value = this.ku(column.ColumnName, row, false, out this.TEThVZ);
-                                if ((string.IsNullOrEmpty(this.TEThVZ) == false))
+                                value = this.ku(column.ColumnName, row, false, out this._FunctionerrorMessage);
+                                if ((string.IsNullOrEmpty(this._FunctionerrorMessage) == false))
                                 {
-                                    messages.Append((u.ait() + (columnMapping.Destination + (u.aiu() + this.TEThVZ))));
+                                    messages.Append((u.ait() + (columnMapping.Destination + (u.aiu() + this._FunctionerrorMessage))));
                                 }
                                 break;
                             }

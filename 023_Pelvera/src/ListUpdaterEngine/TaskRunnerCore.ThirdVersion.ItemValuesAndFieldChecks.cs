@@ -173,14 +173,14 @@ namespace ListUpdaterEngine
                             if(string.Equals(mapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 row[mapping.Source].ToString().Trim();
-                                // ku reports its own problem through TEThVZ. That problem is added
+                                // ku reports its own problem through _FunctionerrorMessage. That problem is added
                                 // to the messages under the destination column name, but the value
                                 // it returned is still used.
-                                mappedValue = ku(column.ColumnName, row, false, out TEThVZ);
+                                mappedValue = ku(column.ColumnName, row, false, out _FunctionerrorMessage);
                                 // Only the first mapping for this destination is used here, unlike
                                 // the loop in B0GnYZ.
-                                if(string.IsNullOrEmpty(TEThVZ)) break;
-                                messages.Append(u.ait() + mapping.Destination + u.aiu() + TEThVZ);
+                                if(string.IsNullOrEmpty(_FunctionerrorMessage)) break;
+                                messages.Append(u.ait() + mapping.Destination + u.aiu() + _FunctionerrorMessage);
                                 break;
                             }
                         }
