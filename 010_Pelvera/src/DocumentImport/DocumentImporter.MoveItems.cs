@@ -85,10 +85,10 @@ namespace DocumentImport
                             continue;
                         }
                     }
-                    catch (Exception hDiwcZ)
+                    catch (Exception ex)
                     {
                         LogManager.GetLogWriter().WriteToLog(ResourceStrings.LogSource(), ResourceStrings.ProcessReaderContext(),
-                            hDiwcZ.Message);
+                            ex.Message);
                     }
                 }
             }
@@ -186,33 +186,33 @@ namespace DocumentImport
                             CompletedProgressUnits = idxProcessed;
                         }
                     }
-                    catch (UnauthorizedAccessException hDiwcZ)
+                    catch (UnauthorizedAccessException ex)
                     {
                         isImplyWarning = false;
                         idxFRes = -1;
                         curFResult = ResourceStrings.FailedResult();
                         curFPerm = ResourceStrings.AccessDeniedFolderMessage();
-                        int hResult = Marshal.GetHRForException(hDiwcZ);
-                        string errorMessage = string.Format(ResourceStrings.AccessDeniedFolderFormat(), idxDestPath, hResult, hDiwcZ.Message);
+                        int hResult = Marshal.GetHRForException(ex);
+                        string errorMessage = string.Format(ResourceStrings.AccessDeniedFolderFormat(), idxDestPath, hResult, ex.Message);
                         LogManager.GetLogWriter().WriteToLog(ResourceStrings.MoveLogSource(), ResourceStrings.MoveContext(), errorMessage);
                     }
-                    catch (IOException hDiwcZ)
+                    catch (IOException ex)
                     {
                         isImplyWarning = false;
                         idxFRes = -1;
                         curFResult = ResourceStrings.FailedResult();
                         curFPerm = ResourceStrings.IOErrorFolderMessage();
-                        int hResult = Marshal.GetHRForException(hDiwcZ);
-                        string errorMessage = string.Format(ResourceStrings.IOErrorFolderFormat(), idxDestPath, hResult, hDiwcZ.Message);
+                        int hResult = Marshal.GetHRForException(ex);
+                        string errorMessage = string.Format(ResourceStrings.IOErrorFolderFormat(), idxDestPath, hResult, ex.Message);
                         LogManager.GetLogWriter().WriteToLog(ResourceStrings.MoveLogSource(), ResourceStrings.MoveContext(), errorMessage);
                     }
-                    catch (Exception hDiwcZ)
+                    catch (Exception ex)
                     {
                         idxFRes = -1;
                         curFResult = ResourceStrings.FailedResult();
-                        curFPerm = hDiwcZ.Message;
+                        curFPerm = ex.Message;
                         LogManager.GetLogWriter().WriteToLog(ResourceStrings.MoveLogSource(), ResourceStrings.MoveContext(),
-                            hDiwcZ.Message);
+                            ex.Message);
                     }
                 }
                 else if (File.Exists(idxCSV))
@@ -256,33 +256,33 @@ namespace DocumentImport
                             CompletedProgressUnits = idxProcessed;
                         }
                     }
-                    catch (UnauthorizedAccessException hDiwcZ)
+                    catch (UnauthorizedAccessException ex)
                     {
                         isImplyWarning = false;
                         idxFRes = -1;
-                        curFPerm = hDiwcZ.Message;
+                        curFPerm = ex.Message;
                         curFResult = ResourceStrings.FileFailedResult();
-                        int hResult = Marshal.GetHRForException(hDiwcZ);
-                        string errorMessage = string.Format(ResourceStrings.AccessDeniedFileFormat(), idxFileDestPath, hResult, hDiwcZ.Message, idxCSV);
+                        int hResult = Marshal.GetHRForException(ex);
+                        string errorMessage = string.Format(ResourceStrings.AccessDeniedFileFormat(), idxFileDestPath, hResult, ex.Message, idxCSV);
                         LogManager.GetLogWriter().WriteToLog(ResourceStrings.MoveLogSource(), ResourceStrings.MoveContext(), errorMessage);
                     }
-                    catch (IOException hDiwcZ)
+                    catch (IOException ex)
                     {
                         isImplyWarning = false;
                         idxFRes = -1;
-                        curFPerm = hDiwcZ.Message;
+                        curFPerm = ex.Message;
                         curFResult = ResourceStrings.FileFailedResult();
-                        int hResult = Marshal.GetHRForException(hDiwcZ);
-                        string errorMessage = string.Format(ResourceStrings.IOErrorFileFormat(), idxFileDestPath, hResult, hDiwcZ.Message, idxCSV);
+                        int hResult = Marshal.GetHRForException(ex);
+                        string errorMessage = string.Format(ResourceStrings.IOErrorFileFormat(), idxFileDestPath, hResult, ex.Message, idxCSV);
                         LogManager.GetLogWriter().WriteToLog(ResourceStrings.MoveLogSource(), ResourceStrings.MoveContext(), errorMessage);
                     }
-                    catch (Exception hDiwcZ)
+                    catch (Exception ex)
                     {
                         idxFRes = -1;
-                        curFPerm = hDiwcZ.Message;
+                        curFPerm = ex.Message;
                         curFResult = ResourceStrings.FileFailedResult();
                         LogManager.GetLogWriter().WriteToLog(ResourceStrings.LogSource(),
-                            ResourceStrings.MoveFileContext(), hDiwcZ.Message);
+                            ResourceStrings.MoveFileContext(), ex.Message);
                     }
                 }
                 else
@@ -298,16 +298,16 @@ namespace DocumentImport
                     CompletedProgressUnits = idxProcessed;
                 }
             }
-            catch (Exception hDiwcZ)
+            catch (Exception ex)
             {
                 endTime = DateTime.Now;
                 curSourcePath = idxCSV;
                 currentPath = idxToPath.Replace(idxRPath, idxBotSPath);
                 idxFRes = -1;
-                curFPerm = hDiwcZ.Message;
+                curFPerm = ex.Message;
                 curFResult = ResourceStrings.MoveFailedResult();
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.LogSource(), ResourceStrings.MoveItemContext(),
-                    hDiwcZ.Message);
+                    ex.Message);
             }
             finally
             {
@@ -325,10 +325,10 @@ namespace DocumentImport
                 idx__dt.Columns.Add(col);
                 importDBRecords.Tables.Add(idx__dt);
             }
-            catch (Exception hDiwcZ)
+            catch (Exception ex)
             {
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.LogSource(), ResourceStrings.CreateTableContext(),
-                    hDiwcZ.Message);
+                    ex.Message);
             }
         }
         public void AddPathRow(string str)
@@ -339,10 +339,10 @@ namespace DocumentImport
                 idxNewRow[ResourceStrings.PathColumnName()] = str;
                 idx__dt.Rows.Add(idxNewRow);
             }
-            catch (Exception hDiwcZ)
+            catch (Exception ex)
             {
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.LogSource(), ResourceStrings.AddRowContext(),
-                    hDiwcZ.Message);
+                    ex.Message);
             }
         }
         public int DeleteEmptyDirectories()
@@ -387,13 +387,13 @@ namespace DocumentImport
                                     idxProcessed++;
                                 }
                             }
-                            catch (Exception hDiwcZ)
+                            catch (Exception ex)
                             {
                                 idxFRes = -1;
-                                curFPerm = hDiwcZ.Message;
+                                curFPerm = ex.Message;
                                 curFResult = ResourceStrings.DeleteFailedResult();
                                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.LogSource(),
-                                    ResourceStrings.DeleteFoldersContext(), hDiwcZ.Message);
+                                    ResourceStrings.DeleteFoldersContext(), ex.Message);
                             }
                             finally
                             {
@@ -408,10 +408,10 @@ namespace DocumentImport
                 }
 
             }
-            catch (Exception hDiwcZ)
+            catch (Exception ex)
             {
                 LogManager.GetLogWriter().WriteToLog(ResourceStrings.LogSource(), ResourceStrings.DeleteFoldersContext(),
-                    hDiwcZ.Message);
+                    ex.Message);
             }
             return folderCou;
         }
@@ -677,9 +677,9 @@ namespace DocumentImport
                     curFileExtension = code.Extension;
                     curFileName = code.Name;
                 }
-                catch (Exception hDiwcZ)
+                catch (Exception ex)
                 {
-                    LogManager.GetLogWriter().WriteToLog(ResourceStrings.LogSource(), ResourceStrings.LoadFileInfoContext(), hDiwcZ);
+                    LogManager.GetLogWriter().WriteToLog(ResourceStrings.LogSource(), ResourceStrings.LoadFileInfoContext(), ex);
                 }
                 finally
                 {
