@@ -863,7 +863,7 @@ namespace BdcFields {
                 resolver = new BDCFieldsResolver();
                 resolver.Url = Context.sl5SsZ.czh + ResourceStrings.bna();
                 resolver.Credentials = Context.sl5SsZ.Kvmqi;
-                Context.sl5SsZ.WGiE2Z.ant(resolver);
+                Context.sl5SsZ.Authenticator.ant(resolver);
                 result = resolver.Resolve(BdcName, BdcEntity, Attrid, Value);
                 if (result.Status == ResolveStatus.UniqueMatch || result.Status == ResolveStatus.MultipleMatch) {
                     resolvedId = result.Identifier.Value;

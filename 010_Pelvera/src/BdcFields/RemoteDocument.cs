@@ -174,7 +174,7 @@ namespace BdcFields
 
         public bool UploadFile(System.IO.Stream content, bool overwrite, out string errorMessage, string comment, bool keepVersions)
         {
-            return site.WGiE2Z.ang(path, metadata, content, overwrite, out errorMessage, comment, keepVersions);
+            return site.Authenticator.ang(path, metadata, content, overwrite, out errorMessage, comment, keepVersions);
         }
 
         /// <summary>
@@ -183,12 +183,12 @@ namespace BdcFields
         /// </summary>
         public bool UploadFileUpdatingMetadata(System.IO.Stream content, bool overwrite, out string errorMessage, string comment, bool keepVersions)
         {
-            return site.WGiE2Z.anh(path, ref metadata, content, overwrite, out errorMessage, comment, keepVersions);
+            return site.Authenticator.anh(path, ref metadata, content, overwrite, out errorMessage, comment, keepVersions);
         }
 
         public bool GetVersionInfo(out string version, out string errorMessage)
         {
-            return site.WGiE2Z.PfXV6Z(path, metadata, out version, out errorMessage);
+            return site.Authenticator.PfXV6Z(path, metadata, out version, out errorMessage);
         }
 
         /// <summary>
@@ -198,7 +198,7 @@ namespace BdcFields
         public bool CheckIn(string comment, bool directCheckIn)
         {
             if (directCheckIn == true)
-                return site.WGiE2Z.anc(path, comment);
+                return site.Authenticator.anc(path, comment);
             else
                 return site.tb(path, comment, Pelvera.Dockit.Importing.Remoting.CheckInType.MinorCheckin);
         }
@@ -210,7 +210,7 @@ namespace BdcFields
 
         public bool Delete()
         {
-            return site.WGiE2Z.anb(path);
+            return site.Authenticator.anb(path);
         }
 
         /// <summary>
@@ -220,7 +220,7 @@ namespace BdcFields
         public bool Rename(string newName)
         {
             string newPath = path.Substring(0, path.LastIndexOf(ResourceStrings.Ρ()) + 1) + newName;
-            if (site.WGiE2Z.anf(path, newPath) == true)
+            if (site.Authenticator.anf(path, newPath) == true)
                 path = newPath;
             else
                 return false;
@@ -234,7 +234,7 @@ namespace BdcFields
 
         public bool UndoCheckOut()
         {
-            return site.WGiE2Z.ane(path);
+            return site.Authenticator.ane(path);
         }
 
         internal void SetMetadata(string key, string value)
@@ -1517,7 +1517,7 @@ namespace BdcFields
         /// </summary>
         public bool Remove()
         {
-            if (site.WGiE2Z.JDuol(path) == true)
+            if (site.Authenticator.JDuol(path) == true)
             {
                 status = Pelvera.Dockit.Importing.Remoting.Status.NotFound;
                 return true;
@@ -1547,7 +1547,7 @@ namespace BdcFields
             listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
             listService.Url = site.czh + ResourceStrings.arm();
             listService.Credentials = site.Kvmqi;
-            site.WGiE2Z.ant(listService);
+            site.Authenticator.ant(listService);
 
             XmlDocument requestDocument = new XmlDocument();
             XmlDocument responseDocument = new XmlDocument();
@@ -1650,7 +1650,7 @@ namespace BdcFields
             status = Pelvera.Dockit.Importing.Remoting.Status.NotVerified;
             try
             {
-                site.WGiE2Z.pJdFkZ(path, out properties);
+                site.Authenticator.pJdFkZ(path, out properties);
             }
             catch (Exception ex)
             {
@@ -1748,7 +1748,7 @@ namespace BdcFields
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
                     listService.Url = site.czh + ResourceStrings.ғ();
                     listService.Credentials = site.Kvmqi;
-                    site.WGiE2Z.ant(listService);
+                    site.Authenticator.ant(listService);
 
                     result = listService.GetListItems(field.FieldName, null, query, viewFields, ResourceStrings.Җ(), queryOptions, null);
                     responseDocument.LoadXml(ResourceStrings.җ() + result.OuterXml);
@@ -1812,7 +1812,7 @@ namespace BdcFields
                     userGroupService = new Pelvera.Dockit.Importing.UserGroupManagement.UserGroup();
                     userGroupService.Url = site.czh + ResourceStrings.ё();
                     userGroupService.Credentials = site.Kvmqi;
-                    site.WGiE2Z.ant(userGroupService);
+                    site.Authenticator.ant(userGroupService);
                     error = "";
                     // This is the last resort; the error text from earlier attempts is cleared
                     // before it. If the group does not exist, the service faults and the catch

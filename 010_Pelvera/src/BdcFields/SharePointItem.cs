@@ -213,7 +213,7 @@ namespace BdcFields
         /// <returns>true if it exists</returns>
         public bool ExistsOnServer()
         {
-            return context.WGiE2Z.amz(serverUrl);
+            return context.Authenticator.amz(serverUrl);
         }
 
         /// <summary>
@@ -254,7 +254,7 @@ namespace BdcFields
                 lists = new Lists();
                 lists.Url = context.czh + ResourceStrings.ғ();
                 lists.Credentials = context.Kvmqi;
-                context.WGiE2Z.ant(lists);
+                context.Authenticator.ant(lists);
 
                 result = lists.UpdateListItems(library.deo, batch);
                 if (result != null)
@@ -1373,7 +1373,7 @@ namespace BdcFields
         {
             string resultCode = "";
             string resultMessage = "";
-            return context.WGiE2Z.PfXV6Z(serverUrl, properties, out resultCode, out resultMessage);
+            return context.Authenticator.PfXV6Z(serverUrl, properties, out resultCode, out resultMessage);
         }
 
         /// <summary>
@@ -1389,7 +1389,7 @@ namespace BdcFields
             Lists lists = new Lists();
             lists.Url = context.czh + ResourceStrings.arm();
             lists.Credentials = context.Kvmqi;
-            context.WGiE2Z.ant(lists);
+            context.Authenticator.ant(lists);
 
             XmlDocument document = new XmlDocument();
             XmlDocument resultDocument = new XmlDocument();
@@ -1463,7 +1463,7 @@ namespace BdcFields
             // serverUrl changes only when the server call succeeds, and FileName keeps the old
             // name.
             string newPath = serverUrl.Substring(0, serverUrl.LastIndexOf(ResourceStrings.Ρ()) + 1) + newName;
-            if (context.WGiE2Z.anf(serverUrl, newPath))
+            if (context.Authenticator.anf(serverUrl, newPath))
             {
                 serverUrl = newPath;
             }
@@ -1514,7 +1514,7 @@ namespace BdcFields
             status = Status.NotVerified;
             try
             {
-                if (!context.WGiE2Z.pJdFkZ(serverUrl, out result))
+                if (!context.Authenticator.pJdFkZ(serverUrl, out result))
                 {
                     status = Status.NotFound;
                     return;
@@ -1535,13 +1535,13 @@ namespace BdcFields
         private void LoadFolders()
         {
             folderInfo = new FolderData();
-            context.WGiE2Z.ana(this, out folderInfo.adp, out folderInfo.ioA4Z);
+            context.Authenticator.ana(this, out folderInfo.adp, out folderInfo.ioA4Z);
         }
 
         private void LoadChildItems()
         {
             folderInfo = new FolderData();
-            context.WGiE2Z.ana(this, out folderInfo.adp);
+            context.Authenticator.ana(this, out folderInfo.adp);
         }
 
         /// <summary>
@@ -1599,7 +1599,7 @@ namespace BdcFields
 
                     lists.Url = context.czh + ResourceStrings.ғ();
                     lists.Credentials = context.Kvmqi;
-                    context.WGiE2Z.ant(lists);
+                    context.Authenticator.ant(lists);
                     result = lists.GetListItems(field.FieldName, null, query, viewFields, ResourceStrings.Җ(), queryOptions, null);
 
                     resultDocument.LoadXml(ResourceStrings.җ() + result.OuterXml);
@@ -1668,7 +1668,7 @@ namespace BdcFields
                     userGroup = new UserGroup();
                     userGroup.Url = context.czh + ResourceStrings.ё();
                     userGroup.Credentials = context.Kvmqi;
-                    context.WGiE2Z.ant(userGroup);
+                    context.Authenticator.ant(userGroup);
                     // The group lookup starts with an empty error, so messages from the two
                     // earlier attempts are dropped once it is reached.
                     error = "";

@@ -259,7 +259,7 @@ namespace DocumentImport
 					listsService = new Lists();
 					listsService.Url = ColumnRegistry.GxUdFZ.sl5SsZ.czh + Resources.ResourceStrings.ғ();
 					listsService.Credentials = bo;
-					ColumnRegistry.GxUdFZ.sl5SsZ.WGiE2Z.ant(listsService);
+					ColumnRegistry.GxUdFZ.sl5SsZ.Authenticator.ant(listsService);
 					document = new XmlDocument();
 					updatesNode = document.CreateNode(XmlNodeType.Element, Resources.ResourceStrings.avv(), "");                     
 					StringBuilder builder = new StringBuilder();

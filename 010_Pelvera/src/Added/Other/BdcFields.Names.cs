@@ -19,7 +19,7 @@ namespace BdcFields
         }
 
         /// <summary>The signed-in connection that prepares the site's service proxies (Context).</summary>
-        internal RemoteAuthenticator WGiE2Z
+        internal RemoteAuthenticator Authenticator
         {
             get { return authenticator; }
         }

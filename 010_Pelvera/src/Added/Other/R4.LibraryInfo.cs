@@ -115,7 +115,7 @@ namespace BdcFields
                     listService = new Pelvera.Dockit.Importing.ListManagement.Lists();
                     listService.Url = string.Concat(site.czh, Resources.ResourceStrings.arm());
                     listService.Credentials = site.Kvmqi;
-                    site.WGiE2Z.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
+                    site.Authenticator.ApplyAuthToSoapClient((SoapHttpClientProtocol)listService);
                     listElement = (XmlElement)listService.GetList(url);
                 }
                 catch (Exception ex)
