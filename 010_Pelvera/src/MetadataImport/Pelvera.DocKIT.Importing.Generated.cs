@@ -557,14 +557,14 @@ namespace MetadataImport
 			m_objFields				= new FlagRecord();
 			m_objMoveRules			= new MoveRuleTable();
 			m_objProfile			= new a.ProfileSchema();
-			this.GUYpNZ().Tables.Add(m_objMainTable.w2WR9Z);
-			this.GUYpNZ().Tables.Add(m_objConnectionTable.w2WR9Z);
-			this.GUYpNZ().Tables.Add(m_objOptionsTable.w2WR9Z);
-			this.GUYpNZ().Tables.Add(m_objProfile.w2WR9Z);
-			this.GUYpNZ().Tables.Add(m_objPathSettings.w2WR9Z);
+			this.GUYpNZ().Tables.Add(m_objMainTable.InnerTable);
+			this.GUYpNZ().Tables.Add(m_objConnectionTable.InnerTable);
+			this.GUYpNZ().Tables.Add(m_objOptionsTable.InnerTable);
+			this.GUYpNZ().Tables.Add(m_objProfile.InnerTable);
+			this.GUYpNZ().Tables.Add(m_objPathSettings.InnerTable);
 			this.GUYpNZ().Tables.Add(m_objSettings.SchemaTable);
-			this.GUYpNZ().Tables.Add(m_objMappings.w2WR9Z);
-			this.GUYpNZ().Tables.Add(m_objMappings.KAttG.w2WR9Z);
+			this.GUYpNZ().Tables.Add(m_objMappings.InnerTable);
+			this.GUYpNZ().Tables.Add(m_objMappings.KAttG.InnerTable);
 			this.GUYpNZ().Tables.Add(m_objFields.Table);
 			this.GUYpNZ().Tables.Add(m_objMoveRules.Schema);
 		}

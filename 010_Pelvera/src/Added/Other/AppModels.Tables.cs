@@ -1,5 +1,5 @@
 // App.Models' tables under the names its ImportJob calls them by (missing from the first commit): the live table as
-// w2WR9Z (as the child tables in ImportModels.cs), and the field mappings (SourceSettings.FieldMappings, an EntryTable
+// InnerTable (as the child tables in ImportModels.cs), and the field mappings (SourceSettings.FieldMappings, an EntryTable
 // whose four columns are the option text, source column, destination key and default value) through its own
 // AddEntry, FindEntry, ClearEntries and GetEntries.
 using System.Data;
@@ -8,7 +8,7 @@ namespace App.Models
 {
     public partial class EntryTable
     {
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return Table; }
         }
@@ -38,7 +38,7 @@ namespace App.Models
 
     public partial class FileNameTable
     {
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return Table; }
         }
@@ -46,7 +46,7 @@ namespace App.Models
 
     public partial class FileNameListTable
     {
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return Table; }
         }

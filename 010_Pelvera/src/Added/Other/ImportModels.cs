@@ -30,7 +30,7 @@ namespace App.Models
         }
 
         /// <summary>The live table, under the name ImportJob.GenerateStructure reads it by.</summary>
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return table; }
         }

@@ -14,7 +14,7 @@ namespace MetadataImport
             CreateTable(nameof(DataTableSchema));
         }
 
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return Table; }
         }
@@ -27,7 +27,7 @@ namespace MetadataImport
             CreateTable(nameof(ConnectionTableSchema));
         }
 
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return Table; }
         }
@@ -43,7 +43,7 @@ namespace MetadataImport
             CreateTable(nameof(ImportOptions), nameof(IsPathRequired), typeof(bool), nameof(AttachmentPathFormat), typeof(int));
         }
 
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return Table; }
         }
@@ -83,7 +83,7 @@ namespace MetadataImport
                 nameof(z86OZ), typeof(string), nameof(dae), typeof(string));
         }
 
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return Table; }
         }

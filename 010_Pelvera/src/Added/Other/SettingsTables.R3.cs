@@ -328,7 +328,7 @@ namespace MetadataImport
         }
     }
 
-    /// <summary>The project's queries and their details (Details; ExportJob's names KAttG and w2WR9Z).</summary>
+    /// <summary>The project's queries and their details (Details; ExportJob's names KAttG and InnerTable).</summary>
     public partial class QueryContext
     {
         private readonly DetailTable details;
@@ -339,7 +339,7 @@ namespace MetadataImport
             details = new DetailTable();
         }
 
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return Table; }
         }
@@ -361,7 +361,7 @@ namespace MetadataImport
                 CreateTable(nameof(QueryContext) + nameof(Details));
             }
 
-            public DataTable w2WR9Z
+            public DataTable InnerTable
             {
                 get { return Table; }
             }
@@ -379,7 +379,7 @@ namespace a
             CreateTable(nameof(ProfileSchema), nameof(S3WTtZ), typeof(bool));
         }
 
-        public DataTable w2WR9Z
+        public DataTable InnerTable
         {
             get { return Table; }
         }
