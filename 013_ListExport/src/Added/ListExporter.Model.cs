@@ -292,7 +292,7 @@ namespace ListExport
         public static System.Globalization.DateTimeFormatInfo GetDateFormat(this ExportContext list) { return new System.Globalization.CultureInfo(list.GetLocaleId()).DateTimeFormat; }
 
         /// <summary>The list's root folder.</summary>
-        public static ExportItemInfo TsD6oZ(this ExportContext list) { return new ExportItemInfo(list.GetRootFolder()); }
+        public static ExportItemInfo RootFolder(this ExportContext list) { return new ExportItemInfo(list.GetRootFolder()); }
 
         /// <summary>A document of the list by its url.</summary>
         public static DocumentRecord LoadDocument(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields)

@@ -68,7 +68,7 @@ namespace ListExport
                     spFolder = (SharePointObjects.ExportContext)objEntity;
                     // A folder is processed through its underlying item, so spItem is set on both
                     // branches, and the path and detail steps below read it with no null check.
-                    spItem = spFolder.TsD6oZ(); createdDateTime = DateTime.Now; modifiedDateTime = DateTime.Now;
+                    spItem = spFolder.RootFolder(); createdDateTime = DateTime.Now; modifiedDateTime = DateTime.Now;
                     // isFolder only decides whether the folder is written as a folder entry: for a
                     // view metadata type, or for physical file export with no metadata file and
                     // with view export on.

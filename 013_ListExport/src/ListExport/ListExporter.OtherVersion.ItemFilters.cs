@@ -85,7 +85,7 @@ namespace ListExport
                 else if (typeof(DocumentEntry).Equals(entry.GetType()))
                 {
                     physicalFile = (DocumentEntry)entry;
-                    item = physicalFile.TsD6oZ();
+                    item = physicalFile.RootFolder();
                     createdDate = DateTime.Now;
                     modifiedDate = DateTime.Now;
                     // A physical file counts as a view export either when metadata is exported as

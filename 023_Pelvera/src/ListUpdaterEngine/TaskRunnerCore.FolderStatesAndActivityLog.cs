@@ -1043,7 +1043,7 @@ namespace ListUpdaterEngine
                         _exportFile = exportObject as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
                         // When the file equals gr's own item, the values come from gr, and jn is
                         // set only in this branch.
-                        if (_exportFile.Equals(gr.TsD6oZ()))        // sharepoint model
+                        if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
                         {
                             jo = this.gr.KsvQaZ().__n35486bd99d56c30be7b46863();
                             jp = this.gr.BYp5WZ();

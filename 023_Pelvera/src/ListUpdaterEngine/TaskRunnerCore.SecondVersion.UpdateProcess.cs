@@ -883,7 +883,7 @@ namespace ListUpdaterEngine
 					if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList )
 					{            
 						__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 list = targetResult as __n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4;	
-						folder = list.TsD6oZ();         
+						folder = list.RootFolder();         
                         fi = folder.__na125081a0ea7a5c88b26f709();
 					}
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceFolder )
@@ -894,7 +894,7 @@ namespace ListUpdaterEngine
 					else if (objectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.TargetFolderItem )
 					{            
 						__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item = targetResult as __n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b;	
-						folder = item.xmaZdZ().TsD6oZ();					
+						folder = item.xmaZdZ().RootFolder();					
 					    fi = folder.__na125081a0ea7a5c88b26f709();
             }
 
@@ -989,7 +989,7 @@ namespace ListUpdaterEngine
                 {
                     // For a list, the handler works on the list's root folder from the open site,
                     // not on the object that was passed in.
-                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.TsD6oZ() : (targetResult as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a );
+                    __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a folder = remoteObjectType == Pelvera.SharePoint.Remoting.RequestManagement.RemoteObjectType.SourceList ? gp.RootFolder() : (targetResult as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a );
                     jp( gx,folder,true,true);                        
                     if (folder != null && !object.ReferenceEquals(folder, gc))
                     {

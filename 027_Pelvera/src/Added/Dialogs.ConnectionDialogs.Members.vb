@@ -423,7 +423,7 @@ Namespace __ncc4788e0565f8959b622c539
 
         ''' <summary>The list as a folder of the tree.</summary>
         Public Function __n146b601a6eddf6b8feebfbba() As __na01460f4534938b7c36e111a
-            Return New __na01460f4534938b7c36e111a(_list.TsD6oZ().Library)
+            Return New __na01460f4534938b7c36e111a(_list.RootFolder().Library)
         End Function
     End Class
 

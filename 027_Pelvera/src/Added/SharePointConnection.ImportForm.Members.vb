@@ -79,7 +79,7 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>The list as a folder of the tree (its node's tag).</summary>
-        Public Function TsD6oZ() As __na01460f4534938b7c36e111a
+        Public Function RootFolder() As __na01460f4534938b7c36e111a
             Return New __na01460f4534938b7c36e111a(_library)
         End Function
     End Class

@@ -1015,7 +1015,7 @@ Public Class ImportForm
                             child = New TreeNode(list.RpBinZ())
                             child.ImageKey = UiText.dgm()
                             child.SelectedImageKey = UiText.dgm()
-                            child.Tag = list.TsD6oZ()
+                            child.Tag = list.RootFolder()
                             child.Nodes.Add(Nothing, UiText.dgh(), UiText.dfa(), UiText.dfa())
                             DestinationTreeView.Invoke(New AddNodeTree(AddressOf node.Nodes.Add), child)
                         End If

@@ -72,7 +72,7 @@ namespace Pelvera.SPListX.Exporting
                     else if (typeof(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4).Equals(source.GetType()))
                     {
                         itemMetadata = (__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4)source;
-                        location = itemMetadata.TsD6oZ();
+                        location = itemMetadata.RootFolder();
                         createdDate = System.DateTime.Now;
                         modifiedDate = System.DateTime.Now;
                         // When the metadata view type is chosen, only the file is exported. The

@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                 if (hw.ListRuleSettings.ApplyExportCondition && hw.MetadataRules.Count > 0)
                 {
                     pXiaR();
-                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.TsD6oZ().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.TsD6oZ().__n8656618e6938e81df7f94dcc(), list.TsD6oZ().__n8656618e6938e81df7f94dcc(), AXP7rZ, qnBPAZ, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.RootFolder().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.RootFolder().__n8656618e6938e81df7f94dcc(), list.RootFolder().__n8656618e6938e81df7f94dcc(), AXP7rZ, qnBPAZ, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
                     var error = string.Empty;
                     MetadataRuleValidationResult result = nt(out error, he, null);
                     if (result == MetadataRuleValidationResult.Satisfied && hw.ListRuleSettings.ExportIfRuleSatisfied)
@@ -1001,9 +1001,9 @@ namespace Pelvera.SPListX.Exporting
                 {
                     qnBPAZ = list.__nc70b9b68fafe49b265fd7b7b().ToString();
                     AXP7rZ = list.__n44743630dc4ac83e8f128480().ToString();
-                    oAwdGZ = list.TsD6oZ().RelativeUrl;
+                    oAwdGZ = list.RootFolder().RelativeUrl;
                     gy = list.BYp5WZ();
-                    gw = list.TsD6oZ().RelativeUrl;
+                    gw = list.RootFolder().RelativeUrl;
                     hOgfZZ = string.Empty;
                     gx = string.Empty;
                 }
