@@ -16,9 +16,9 @@ namespace a
         {
             System.String dateCheckMessage = "";
             System.Boolean alternateApplied = false;
-            // An empty string from nZG2jZ means the created-date checks passed. Any other text
+            // An empty string from CheckServiceStatusForSystemDate means the created-date checks passed. Any other text
             // skips the whole created block and is appended to RHTEP with gy set.
-            dateCheckMessage = nZG2jZ(false, true);
+            dateCheckMessage = CheckServiceStatusForSystemDate(false, true);
             if (dateCheckMessage == "")
             {
                 // When the import switch is off, qPBhn, gy and RHTEP are left exactly as they
@@ -221,7 +221,7 @@ namespace a
             // The second argument false selects the modified-date checks. This block follows the
             // same rules as the created block, with hd and he in place of qPBhn and hc, and gz and
             // ir in place of gy and RHTEP.
-            dateCheckMessage = nZG2jZ(false, false);
+            dateCheckMessage = CheckServiceStatusForSystemDate(false, false);
             if (dateCheckMessage == "")
             {
                 if (gf.MetadataSettings.ImportFolderModifiedDate)
@@ -393,7 +393,7 @@ namespace a
             System.String dateCheckMessage = "";
             // The same created-date checks as for folders, SetFolderDates(false, true), gate this
             // date.
-            dateCheckMessage = nZG2jZ(false, true);
+            dateCheckMessage = CheckServiceStatusForSystemDate(false, true);
             System.Boolean alternateApplied = false;
             if (dateCheckMessage == "")
             {
@@ -563,14 +563,14 @@ namespace a
         }
 
         /// <summary>
-        /// Overload with no folder. It uses the modified-date checks, nZG2jZ(false, false), and
+        /// Overload with no folder. It uses the modified-date checks, CheckServiceStatusForSystemDate(false, false), and
         /// works from the hg value already set.
         /// </summary>
         private void SetDiscussionLastUpdatedDate()
         {
             System.String dateCheckMessage = "";
             System.Boolean alternateApplied = false;
-            dateCheckMessage = nZG2jZ(false, false);
+            dateCheckMessage = CheckServiceStatusForSystemDate(false, false);
             if (dateCheckMessage == "")
             {
                 if (gf.MetadataSettings.ImportDiscussionBoardLastUpdatedDate)
@@ -715,7 +715,7 @@ namespace a
             System.String dateCheckMessage = "";
             System.Boolean alternateApplied = false;
 
-            dateCheckMessage = nZG2jZ(true, true);
+            dateCheckMessage = CheckServiceStatusForSystemDate(true, true);
             // When kh is set and kh.czw is true, the created block runs even if the check failed.
             // In that case the check message is dropped and not logged.
             if ((dateCheckMessage == "") || (kh != null && kh.czw))
@@ -877,7 +877,7 @@ namespace a
 
             // The modified block has no kh.czw bypass, so any check failure skips it and is logged
             // to ir.
-            dateCheckMessage = nZG2jZ(true, false);
+            dateCheckMessage = CheckServiceStatusForSystemDate(true, false);
             if (dateCheckMessage == "")
             {
                 if (gf.MetadataSettings.ImportFileModifiedDate)

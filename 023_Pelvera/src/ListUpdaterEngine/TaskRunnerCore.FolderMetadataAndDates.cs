@@ -537,7 +537,7 @@ namespace ListUpdaterEngine
 
 		/// <summary>
 		/// Sets the created date and then the modified date; the two blocks follow the same steps.
-		/// If the preliminary check nZG2jZ returns text, it is reported as a warning and the option
+		/// If the preliminary check CheckServiceStatusForSystemDate returns text, it is reported as a warning and the option
 		/// switch is skipped.
 		/// </summary>
 		private void ApplyFolderDateMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
@@ -549,7 +549,7 @@ namespace ListUpdaterEngine
 				hn = false;
 				hk = false;
 				RHTEP = "";
-				text2 = nZG2jZ(false, true);
+				text2 = CheckServiceStatusForSystemDate(false, true);
 				if (string.IsNullOrEmpty(text2))
 				{
 					switch (gn.Metadata.FolderCreatedDateOptions)
@@ -737,7 +737,7 @@ namespace ListUpdaterEngine
 				hn = false;
 				hl = false;
 				GC4gBZ = "";
-				text6 = nZG2jZ(false, false);
+				text6 = CheckServiceStatusForSystemDate(false, false);
 				if (string.IsNullOrEmpty(text6))
 				{
 					switch (gn.Metadata.FolderModifiedDateOptions)

@@ -354,9 +354,9 @@ namespace ListUpdaterEngine
                 hk = false;
                 RHTEP = "";
                 DateTime baseDate = DateTime.MinValue;
-                // A non-empty result from nZG2jZ skips all created-date handling. The error is
+                // A non-empty result from CheckServiceStatusForSystemDate skips all created-date handling. The error is
                 // only recorded in the else branch.
-                createdError = this.nZG2jZ(true, true);
+                createdError = this.CheckServiceStatusForSystemDate(true, true);
 
                 if (string.IsNullOrEmpty(createdError))
                 {
@@ -552,7 +552,7 @@ namespace ListUpdaterEngine
                 ir = "";
                 // The second argument false selects the modified-date check. A non-empty result
                 // skips this part and is recorded in the else branch.
-                modifiedError = this.nZG2jZ(true, false);
+                modifiedError = this.CheckServiceStatusForSystemDate(true, false);
                 if (string.IsNullOrEmpty(modifiedError))
                 {
                     switch (gn.Metadata.FileModifiedDateOptions)

@@ -638,7 +638,7 @@ namespace ListUpdaterEngine
                 this.dj = false;
                 this.dg = false;
                 this.RHTEP = "";
-                createdError = this.nZG2jZ(false, true);
+                createdError = this.CheckServiceStatusForSystemDate(false, true);
                 if ((System.String.IsNullOrEmpty(createdError) == true))
                 {
                     switch (this.gl.Metadata.FolderCreatedDateOptions)
@@ -813,7 +813,7 @@ namespace ListUpdaterEngine
                 this.dj = false;
                 this.dh = false;
                 this.GC4gBZ = "";
-                modifiedError = this.nZG2jZ(false, false);
+                modifiedError = this.CheckServiceStatusForSystemDate(false, false);
                 if ((System.String.IsNullOrEmpty(modifiedError) == true))
                 {
                     switch (this.gl.Metadata.FolderModifiedDateOptions)

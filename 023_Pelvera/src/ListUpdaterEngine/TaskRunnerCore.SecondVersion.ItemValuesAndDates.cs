@@ -323,7 +323,7 @@ namespace ListUpdaterEngine
         }
         /// <summary>
         /// Sets the created and modified dates of an item. Each date goes through the same steps:
-        /// check with nZG2jZ, pick a value by option, fall back to an alternate on error, record
+        /// check with CheckServiceStatusForSystemDate, pick a value by option, fall back to an alternate on error, record
         /// the error, then write it when the item's check passes.
         /// </summary>
         private void il(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
@@ -349,7 +349,7 @@ namespace ListUpdaterEngine
                 dg = false;
                 RHTEP = "";
                 minDate = DateTime.MinValue;
-                createdError = nZG2jZ(true, true);
+                createdError = CheckServiceStatusForSystemDate(true, true);
                 if (string.IsNullOrEmpty(createdError))
                 {
                     // minDate is always MinValue here. Setting l1yHZ to it marks that no
@@ -543,7 +543,7 @@ namespace ListUpdaterEngine
                 dj = false;
                 dh = false;
                 em = "";
-                modifiedError = nZG2jZ(true, false);
+                modifiedError = CheckServiceStatusForSystemDate(true, false);
                 if (string.IsNullOrEmpty(modifiedError))
                 {
                     switch (gl.Metadata.FileModifiedDateOptions)

@@ -416,7 +416,7 @@ namespace ListUpdaterEngine
             string validationError = "";
             // Validation runs first. Dates are worked out only when it returns an empty string.
             // Otherwise its message is recorded in the else branch at the end.
-            validationError = nZG2jZ(true);
+            validationError = CheckServiceStatusForSystemDate(true);
             bool alternateDateApplied = false;
             if(validationError == "")
             {
