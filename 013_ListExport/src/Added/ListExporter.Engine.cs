@@ -692,7 +692,7 @@ namespace ListExport
 
         private partial class FolderRequestPayload
         {
-            private Guid PqdTaZ;
+            private Guid _listGuid;
         }
 
         private partial class ItemExporter
@@ -702,7 +702,7 @@ namespace ListExport
 
         private partial class FolderExportHandler
         {
-            private Guid PqdTaZ;
+            private Guid _listGuid;
             private string po;
         }
     }

@@ -453,7 +453,7 @@ namespace ListExport
                 this.drDtpZ = sourceList;
                 this.ppyWz = this.drDtpZ.KsvQaZ();
                 this.pj = destinationUrl;
-                this.PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
+                this._listGuid = sourceList.__n75d6f53eed260574c386292f();
 
                 if (view != null)
                 {
@@ -717,7 +717,7 @@ namespace ListExport
                 this.pq = runnerCore;
                 this.po = sourceList.__na125081a0ea7a5c88b26f709();
                 this.pp = destinationUrl;
-                this.PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
+                this._listGuid = sourceList.__n75d6f53eed260574c386292f();
                 this.QhSTl = parentENodePath;
 
                 this.ppyWz = this.pq.ppyWz;

@@ -16,7 +16,7 @@ namespace a {
                 FHnhGZ = folder.ParentWeb.Url;
                 vb = relativeUrl;
                 vc = targetFolder.FolderUrl;
-                PqdTaZ = folder.ContainingList.ID;
+                _listGuid = folder.ContainingList.ID;
                 vg = progress;
                 slfJ7 = progress;
                 vf = vj.cyy;
@@ -116,7 +116,7 @@ namespace a {
             
             public System.Guid ListGuid {
                 get {
-                    return PqdTaZ;
+                    return _listGuid;
                 }
             }
             

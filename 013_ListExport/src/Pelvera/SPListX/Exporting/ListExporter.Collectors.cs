@@ -37,7 +37,7 @@ namespace Pelvera.SPListX.Exporting
                 mh = relativeUrl;
                 mi = viewFilesBasePath;
                                 
-                PqdTaZ = listGuid;
+                _listGuid = listGuid;
                 
                 // The remaining-files count is stored in two fields; both start at the same value.
                 mm = remainingFilesCount;
@@ -293,7 +293,7 @@ namespace Pelvera.SPListX.Exporting
 
             Guid uA5kPZ.ListGuid
             {
-                get { return PqdTaZ; }
+                get { return _listGuid; }
             }
 
             #endregion
@@ -418,7 +418,7 @@ namespace Pelvera.SPListX.Exporting
                 mp = relativeUrl;
                 mq = webRelativeUrl;
                                 
-                PqdTaZ = listGuid;
+                _listGuid = listGuid;
                 
                 mu = remainingFilesCount;
                 slfJ7 = remainingFilesCount;
@@ -637,7 +637,7 @@ namespace Pelvera.SPListX.Exporting
 
             public Guid ListGuid
             {
-                get { return PqdTaZ; }
+                get { return _listGuid; }
             }
             #endregion
 
@@ -885,7 +885,7 @@ namespace Pelvera.SPListX.Exporting
                 nc = relativeUrl;
                 nd = viewFilesBasePath;
                                 
-                PqdTaZ = listGuid;
+                _listGuid = listGuid;
                 
                 nh = remainingFilesCount;
                 slfJ7 = remainingFilesCount;
@@ -1100,7 +1100,7 @@ namespace Pelvera.SPListX.Exporting
 
             public Guid ListGuid
             {
-                get { return PqdTaZ; }
+                get { return _listGuid; }
             }
             #endregion
 

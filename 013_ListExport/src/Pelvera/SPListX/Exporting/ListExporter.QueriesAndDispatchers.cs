@@ -200,7 +200,7 @@ namespace Pelvera.SPListX.Exporting
                 drDtpZ = sourceList;
                 ppyWz = drDtpZ.KsvQaZ();
                 tw = destinationUrl;
-                PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
+                _listGuid = sourceList.__n75d6f53eed260574c386292f();
 
                 // When view is null, yfvVX and NR0vx keep whatever they held before this call.
                 if (view != null)

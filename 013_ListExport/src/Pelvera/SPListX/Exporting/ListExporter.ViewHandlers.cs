@@ -442,7 +442,7 @@ namespace Pelvera.SPListX.Exporting
 				// core, not from sourceList.
 				th = sourceList.__na125081a0ea7a5c88b26f709();
 				ti = destinationUrl;
-				PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
+				_listGuid = sourceList.__n75d6f53eed260574c386292f();
 				QhSTl = parentENodePath;
 				ppyWz = tj.ppyWz;
 				drDtpZ = tj.drDtpZ;
