@@ -83,7 +83,7 @@ namespace App.ExportFilters
         /// <summary>Less than.</summary>
         public static RuleExpression xufd7Z(string fieldName, string fieldType, string value) { return Compare("Lt", fieldName, fieldType, value); }
         /// <summary>Greater than.</summary>
-        public static RuleExpression xufCyZ(string fieldName, string fieldType, string value) { return Compare("Gt", fieldName, fieldType, value); }
+        public static RuleExpression GreaterThan(string fieldName, string fieldType, string value) { return Compare("Gt", fieldName, fieldType, value); }
         /// <summary>Less than or equal (upper bound of a date range).</summary>
         public static RuleExpression bq(string fieldName, string fieldType, string value) { return Compare("Leq", fieldName, fieldType, value); }
         /// <summary>Greater than or equal (lower bound of a date range).</summary>

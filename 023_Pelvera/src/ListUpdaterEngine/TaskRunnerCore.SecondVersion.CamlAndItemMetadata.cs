@@ -102,7 +102,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ani()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.xufCyZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.GreaterThan(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ank()))
 					{
@@ -157,7 +157,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ani()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.xufCyZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.GreaterThan(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ank()))
 					{
@@ -226,7 +226,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ani()))
 					{
-						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.xufCyZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.pn(new a.c[] { existing, a.qrUBcZ.GreaterThan(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ank()))
 					{
@@ -277,7 +277,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(compareOperator, a.y.ani()))
 					{
-						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.xufCyZ(fieldName, fieldType, fieldValue) });
+						combined = a.o.xTt9XZ(new a.c[] { existing, a.qrUBcZ.GreaterThan(fieldName, fieldType, fieldValue) });
 					}
 					else if (string.Equals(compareOperator, a.y.ank()))
 					{
@@ -339,7 +339,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(compareOperator, a.y.ani()))
 				{
-					condition = a.qrUBcZ.xufCyZ(fieldName, fieldType, fieldValue);
+					condition = a.qrUBcZ.GreaterThan(fieldName, fieldType, fieldValue);
 				}
 				else if (string.Equals(compareOperator, a.y.agb()))
 				{
@@ -760,7 +760,7 @@ namespace ListUpdaterEngine
 		/// <summary>
 		/// Reports required fields that are still empty on the item, appending one message per
 		/// field to MetadataValidationMessage and setting dd. Fields are skipped when they fail q4CKF, when their name
-		/// is not in gs's set, when rtMrnZ is non-empty, or when they are already mapped in gq.ayi.
+		/// is not in gs's set, when GetDefaultValue is non-empty, or when they are already mapped in gq.ayi.
 		/// </summary>
 		private void CheckRequiredFields(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b item)
 		{
@@ -776,7 +776,7 @@ namespace ListUpdaterEngine
 				{
 					foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 field in this.gp.__nec6e1c77fb34b500939e1aa0())
 					{
-						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ()) && field.rtMrnZ() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.d6vDpZ()))
+						if (field != null && field.q4CKF() && this.gs.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ()) && field.GetDefaultValue() == string.Empty && !this.gq.ayi.ContainsValue(field) && item != null && this.IsFieldValueEmpty(item, field.d6vDpZ()))
 						{
 							this.dd = true;
 							if (this.MetadataValidationMessage != string.Empty && !this.MetadataValidationMessage.EndsWith(a.y.ε()))

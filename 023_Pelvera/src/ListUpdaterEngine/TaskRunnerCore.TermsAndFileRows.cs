@@ -348,7 +348,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
-						result = a.j.bz(condition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(condition, a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiy()))
 					{
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
-						result = a.j.xTt9XZ(condition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiy()))
 					{
@@ -472,7 +472,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
-						result = a.j.bz(combinedCondition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(combinedCondition, a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiy()))
 					{
@@ -523,7 +523,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
-						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiy()))
 					{
@@ -586,7 +586,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(fileValueSourceType, b.y.aiw()))
 				{
-					result = a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value);
+					result = a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value);
 				}
 				else if (string.Equals(fileValueSourceType, b.y.aan()))
 				{

@@ -251,7 +251,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.xufCyZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
@@ -331,7 +331,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.xufCyZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
@@ -426,7 +426,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.xufCyZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.bz(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
@@ -504,7 +504,7 @@ namespace App.ExportFilters {
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                     {
-                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.xufCyZ(fieldName, fieldType, fieldValue) });
+                        result = RuleGroup.xTt9XZ(new CompositeRule[] { left, RuleExpression.GreaterThan(fieldName, fieldType, fieldValue) });
                     }
                     else if (string.Equals(operatorText, StringTable.ReadStringAt40202Len4()))
                     {
@@ -636,7 +636,7 @@ namespace App.ExportFilters {
                 }
                 else if (string.Equals(operatorText, StringTable.ReadStringAt6Len2()))
                 {
-                    expression = RuleExpression.xufCyZ(fieldName, fieldType, fieldValue);
+                    expression = RuleExpression.GreaterThan(fieldName, fieldType, fieldValue);
                 }
                 else if (string.Equals(operatorText, StringTable.ReadStringAt32Len2()))
                 {
