@@ -547,7 +547,7 @@ namespace a
                             bWxRE = 0;
                             xmw2z = "";
 
-                            XxJjXZ = string.Empty;
+                            errorDetails = string.Empty;
 
                             ev = "";
                             ew = "";
@@ -592,7 +592,7 @@ namespace a
                                             bWxRE = 0;
                                             xmw2z = "";
 
-                                            XxJjXZ = string.Empty;
+                                            errorDetails = string.Empty;
 
                                             ev = "";
                                             ew = "";
@@ -683,7 +683,7 @@ namespace a
                             bWxRE = 0;
                             xmw2z = "";
 
-                            XxJjXZ = string.Empty;
+                            errorDetails = string.Empty;
 
                             ev = "";
                             ew = "";
@@ -933,7 +933,7 @@ namespace a
 
                                             ez = bo.axa();
 
-                                            XxJjXZ = string.Empty;
+                                            errorDetails = string.Empty;
 
                                             fa = version.ID.ToString();
                                             fb = bo.axa();
@@ -1006,7 +1006,7 @@ namespace a
 
                             ez = bo.axa();
 
-                            XxJjXZ = string.Empty;
+                            errorDetails = string.Empty;
 
                             fa = bo.axa();
                             fb = bo.axa();

@@ -292,7 +292,7 @@ namespace ListUpdaterEngine
 						// set, has no default, is not already mapped in gs.bbn and its value on
 						// the item is empty. Each missing attribute sets hh, which makes mt reject
 						// the item.
-						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.d6vDpZ()) && value.rtMrnZ() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.d6vDpZ()))
+						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.d6vDpZ()) && value.GetDefaultValue() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.d6vDpZ()))
 						{
 							hh = true;
 							if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(b.y.aay()))
@@ -468,14 +468,14 @@ namespace ListUpdaterEngine
 				return false;
 			}
 			// A missing required value overrides any earlier status with -800, increments ju and
-			// clears XxJjXZ.
+			// clears errorDetails.
 			if (hh)
 			{
 				ju++;
 				bWxRE = -800;
 				jl = b.y.agm();
 				xmw2z = b.y.agn();
-				XxJjXZ = string.Empty;
+				errorDetails = string.Empty;
 				ZmeCY();
 				eaBt();
 				return false;

@@ -838,7 +838,7 @@ namespace ListUpdaterEngine
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.XxJjXZ)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails)
                         );
                     iw.Flush();
                     // A negative error number or a non-empty error text counts as a failure; it
@@ -861,7 +861,7 @@ namespace ListUpdaterEngine
                     this.nk();
                     jl = string.Empty;
                     xmw2z = string.Empty;
-                    XxJjXZ = string.Empty;
+                    errorDetails = string.Empty;
                 }
             }
             catch (Exception e)
@@ -896,7 +896,7 @@ namespace ListUpdaterEngine
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.XxJjXZ));
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails));
                     ix.Flush();
                 }
             }
@@ -980,7 +980,7 @@ namespace ListUpdaterEngine
             
             // reset error log columns
             xmw2z = string.Empty;
-            XxJjXZ = string.Empty;
+            errorDetails = string.Empty;
             jl = string.Empty;
             this.jm = System.DateTime.Now;
         }
@@ -1094,7 +1094,7 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// This method is used to append the given error description to the xmw2z and xxjjxz variables to be written to the error log
+        /// This method is used to append the given error description to the xmw2z and errorDetails variables to be written to the error log
         /// </summary>
         /// <param name="message">message</param>
         /// <param name="bAppendNewLine">bAppendNewLine</param>
@@ -1118,17 +1118,17 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    // Otherwise the message goes to XxJjXZ on its own line, indented by two spaces
+                    // Otherwise the message goes to errorDetails on its own line, indented by two spaces
                     // unless it already starts with them.
-                    if (!string.IsNullOrEmpty(XxJjXZ))
+                    if (!string.IsNullOrEmpty(errorDetails))
                     {
-                        XxJjXZ +=  System.Environment.NewLine;
+                        errorDetails +=  System.Environment.NewLine;
                     }
                     if (!message.StartsWith("  "))
                     {
                         message = "  " + message;
                     }
-                    XxJjXZ += message;
+                    errorDetails += message;
                 }
             }
         }

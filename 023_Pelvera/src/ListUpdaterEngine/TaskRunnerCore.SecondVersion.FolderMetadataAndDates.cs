@@ -330,12 +330,12 @@ namespace ListUpdaterEngine
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 mappedColumn in this.gp.__nec6e1c77fb34b500939e1aa0())
                     {
                         // A column is checked only if it is non-null, q4CKF() is true, it is
-                        // listed in gs, rtMrnZ() is empty, and it is not already a value in
+                        // listed in gs, GetDefaultValue() is empty, and it is not already a value in
                         // gq.ayi.
                         if (((((mappedColumn != null) 
                                         && (mappedColumn.q4CKF() == true)) 
                                         && (((this.gs.__n52f93d682d7c9df3b8bd9705.Contains(mappedColumn.d6vDpZ()) == true) 
-                                        && (string.Equals(mappedColumn.rtMrnZ(), string.Empty, StringComparison.Ordinal) == true)))) 
+                                        && (string.Equals(mappedColumn.GetDefaultValue(), string.Empty, StringComparison.Ordinal) == true)))) 
                                         && (this.gq.ayi.ContainsValue(mappedColumn) == false)))
                         {
                             if (((e != null) 
@@ -549,7 +549,7 @@ namespace ListUpdaterEngine
                     this.bWxRE = -800;
                     this.ff = a.y.ack();
                     this.xmw2z = a.y.ali();
-                    this.XxJjXZ = string.Empty;
+                    this.errorDetails = string.Empty;
                     this.ZmeCY();
                     this.eaBt();
                     return false;
