@@ -435,8 +435,8 @@ namespace ListUpdaterEngine
                         }
                         // A choice value counts as empty after removing every u.ajs() and
                         // trimming. It counts as missing only when the field has no default
-                        // (rtMrnZ empty).
-                        if (isContentTypeField && (((this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true) && ((field.rtMrnZ() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
+                        // (GetDefaultValue empty).
+                        if (isContentTypeField && (((this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true) && ((field.GetDefaultValue() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
                         {
                             requiredValueMissing = true;
                             messages.AppendLine(u.zh() + field.ytPx1Z() + u.ajt());
@@ -454,7 +454,7 @@ namespace ListUpdaterEngine
                         if (isContentTypeField)
                         {
                             bool isRequired = (this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
-                            if ((isRequired && (field.rtMrnZ() == string.Empty)) && (fieldValue == string.Empty))
+                            if ((isRequired && (field.GetDefaultValue() == string.Empty)) && (fieldValue == string.Empty))
                             {
                                 requiredValueMissing = true;
                                 messages.AppendLine(u.zh() + field.ytPx1Z() + u.ajt());

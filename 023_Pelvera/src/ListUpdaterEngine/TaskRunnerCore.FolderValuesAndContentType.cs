@@ -454,8 +454,8 @@ namespace ListUpdaterEngine
 					{
 						bool isRequired = (gu == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
 
-						// A field with a non-empty rtMrnZ value is never reported as missing.
-						if (isRequired && field.rtMrnZ() == string.Empty && convertedValue.Replace(b.y.adj(), "").Trim() == string.Empty)
+						// A field with a non-empty GetDefaultValue value is never reported as missing.
+						if (isRequired && field.GetDefaultValue() == string.Empty && convertedValue.Replace(b.y.adj(), "").Trim() == string.Empty)
 						{
 							hasMissingRequired = true;
 							messages.AppendLine(b.y.adk() + field.ytPx1Z() + b.y.adl());
@@ -473,7 +473,7 @@ namespace ListUpdaterEngine
 						{
 							bool isRequired = (gu == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
 
-							if (isRequired && field.rtMrnZ() == string.Empty && convertedValue == string.Empty)
+							if (isRequired && field.GetDefaultValue() == string.Empty && convertedValue == string.Empty)
 							{
 								hasMissingRequired = true;
 								messages.AppendLine(b.y.adk() + field.ytPx1Z() + b.y.adl());

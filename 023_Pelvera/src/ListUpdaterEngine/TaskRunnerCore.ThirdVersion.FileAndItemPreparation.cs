@@ -502,12 +502,12 @@ namespace ListUpdaterEngine
             {
                 foreach (__nd840af5e531319a76129f339 field in fq.__nec6e1c77fb34b500939e1aa0())
                 {
-                    // A field counts only if it passes q4CKF, is in fw's set, has an empty rtMrnZ
+                    // A field counts only if it passes q4CKF, is in fw's set, has an empty GetDefaultValue
                     // value, is not already mapped in fp.awf, and is empty on the item. All of
                     // these conditions must hold.
                     if (field != null && field.q4CKF() &&
                         fw.__n52f93d682d7c9df3b8bd9705.Contains(field.d6vDpZ()) &&
-                        field.rtMrnZ() == string.Empty &&
+                        field.GetDefaultValue() == string.Empty &&
                         !fp.awf.ContainsValue(field) &&
                         item != null &&
                         IsFieldValueEmpty(item, field.d6vDpZ()))

@@ -381,7 +381,7 @@ namespace ListUpdaterEngine
 
         /// <summary>
         /// Adds a "+ name" line to _UpdateStatus for each rule column that is in the metadata list,
-        /// has an empty rtMrnZ value, is not a mapped value, and is empty on the item.
+        /// has an empty GetDefaultValue value, is not a mapped value, and is empty on the item.
         /// </summary>
         private void ConflictingColumnsList(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a Item)
         {
@@ -404,7 +404,7 @@ namespace ListUpdaterEngine
                             {
                                 if (_metadataColumnsList.__n52f93d682d7c9df3b8bd9705.Contains(metaData.d6vDpZ()))
                                 {
-                                    if (metaData.rtMrnZ() == string.Empty)
+                                    if (metaData.GetDefaultValue() == string.Empty)
                                     {
                                         // Columns already used as a mapping target are skipped, so
                                         // they are never reported as conflicting.
