@@ -177,7 +177,7 @@ namespace DocumentImport
 					dateFormat = AppConfig2.DateFormats.dbf;
 				}
 				// The cast to int truncates toward zero, so 8.5 is passed as 8.
-				C2TRfZ.__nb394c3d17d2110ec285b16dc(ez, dateFormat, currentPath, j1TU1Z, (int)elapsed);
+				_eventSource.__nb394c3d17d2110ec285b16dc(ez, dateFormat, currentPath, j1TU1Z, (int)elapsed);
 			}
 			catch (Exception ex)
 			{
@@ -579,7 +579,7 @@ namespace DocumentImport
 			dw = string.Empty;
 			dy = new DomainContext();
 
-			C2TRfZ = new ImportTimer();
+			_eventSource = new ImportTimer();
 			TBRI1Z = string.Empty;
 			et = string.Empty;
 			

@@ -621,7 +621,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                return this.C2TRfZ;
+                return this._eventSource;
             }
         }
 
@@ -1011,7 +1011,7 @@ namespace ListUpdaterEngine
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
                 string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
 
-                this.C2TRfZ.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.Wu0LBZ, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
+                this._eventSource.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.Wu0LBZ, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
             }
             catch (Exception e)
             {

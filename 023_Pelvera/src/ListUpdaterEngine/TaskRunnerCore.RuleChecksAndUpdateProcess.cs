@@ -247,7 +247,7 @@ namespace ListUpdaterEngine
             GC4gBZ = "";
             iu = DocKITListManagement12.SPContentApprovalStatusType.Pending;
             iv = "";
-            C2TRfZ = new ExportEventSource();
+            _eventSource = new ExportEventSource();
             TBRI1Z = string.Empty;
             jh = string.Empty;
             jo = "";

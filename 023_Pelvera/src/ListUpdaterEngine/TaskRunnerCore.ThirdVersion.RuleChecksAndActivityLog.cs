@@ -349,7 +349,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                return C2TRfZ;
+                return _eventSource;
             }
         }
 
@@ -742,7 +742,7 @@ namespace ListUpdaterEngine
                     Wu0LBZ = NEChGZ * hp + (j1TU1Z / (double)hq);
                 }
                 activity = XPmaEZ;
-                C2TRfZ.__nb394c3d17d2110ec285b16dc(gy, activity, gz, j1TU1Z, (int)Wu0LBZ);
+                _eventSource.__nb394c3d17d2110ec285b16dc(gy, activity, gz, j1TU1Z, (int)Wu0LBZ);
             }
             catch (Exception ex)
             {

@@ -217,11 +217,11 @@ namespace Pelvera.SPListX.Exporting
             }
             finally
             {
-                // This runs whether or not the lookup succeeded, so C2TRfZ always receives some
+                // This runs whether or not the lookup succeeded, so _eventSource always receives some
                 // value of ir.
                 try
                 {
-                    C2TRfZ.__n2cdc942ab7dead876c714357(ir, bg.akc());
+                    _eventSource.__n2cdc942ab7dead876c714357(ir, bg.akc());
                 }
                 catch (Exception ex)
                 {
@@ -298,9 +298,9 @@ namespace Pelvera.SPListX.Exporting
                 // When ZLQ3L matches bg.aex(), the overload that also takes the totals mj and mi
                 // is used.
                 if (ZLQ3L == bg.aex())
-                    C2TRfZ.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, (ulong)mj, (ulong)mi, XTG6kZ, GfrrfZ, E0Sjd);
                 else
-                    C2TRfZ.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
+                    _eventSource.__nb394c3d17d2110ec285b16dc(ks, E1WXf, path, j1TU1Z, (int)Wu0LBZ, h8Yv8, jb, XTG6kZ, GfrrfZ, E0Sjd);
             }
             catch (Exception ex)
             {

@@ -171,7 +171,7 @@ namespace Pelvera.SPListX.Exporting
         {
             // Every field starts at a known value, either empty or a constant, so the first
             // SaveTrackingRow and the per-item logic never see null strings or lists.
-            C2TRfZ = new __na963f81adc3205f5338c655e.ExportEventSource();
+            _eventSource = new __na963f81adc3205f5338c655e.ExportEventSource();
             TBRI1Z = string.Empty;
             dq = string.Empty;
             E1WXf = b.ar.aab();

@@ -799,7 +799,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 kc = true;
-                C2TRfZ.__nb06bdf2b71adef520bb5f375(false);
+                _eventSource.__nb06bdf2b71adef520bb5f375(false);
             }
             catch (Exception ex)
             {

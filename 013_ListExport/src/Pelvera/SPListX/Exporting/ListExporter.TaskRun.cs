@@ -492,7 +492,7 @@ namespace Pelvera.SPListX.Exporting
         }
 
         /// <summary>
-        /// Sets the cancel flag and signals C2TRfZ. The method returns false whether or not the
+        /// Sets the cancel flag and signals _eventSource. The method returns false whether or not the
         /// signal succeeds.
         /// </summary>
         public bool CancelTask()
@@ -500,7 +500,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 dg = true;
-                C2TRfZ.__nb06bdf2b71adef520bb5f375(false);
+                _eventSource.__nb06bdf2b71adef520bb5f375(false);
             }
             catch (Exception ex)
             {
