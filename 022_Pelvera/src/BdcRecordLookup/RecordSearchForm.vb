@@ -29,7 +29,7 @@ Public Class RecordSearchForm
         InitializeComponent()
         ' The count label stays hidden until a search has run.
         MatchedRecordLabel.Visible = False
-        yszPVZ = fieldMap
+        _bdcField = fieldMap
         fs = connector
         recordService = New ListUpdaterEngine.LookupService(serializedDocumentId, connector)
     End Sub
@@ -62,7 +62,7 @@ Public Class RecordSearchForm
         Dim field As String
         Try
             'acuiting primary field value and Secondary key values
-            listFields = recordService.__n86edbaa8ecb01ddecc6247f0(yszPVZ, primaryBdcFieldKey)
+            listFields = recordService.__n86edbaa8ecb01ddecc6247f0(_bdcField, primaryBdcFieldKey)
             ' If the call returns Nothing, For Each throws, and the error is logged with the combo
             ' box left empty.
             For Each field In listFields
@@ -101,7 +101,7 @@ Public Class RecordSearchForm
 
         displayName = fieldKey
 
-        For Each mapping As __n9571a7e38acef1757c493517.FieldMapping In yszPVZ.__ne076367b87d8001260849ec1().__nec6e1c77fb34b500939e1aa0()
+        For Each mapping As __n9571a7e38acef1757c493517.FieldMapping In _bdcField.__ne076367b87d8001260849ec1().__nec6e1c77fb34b500939e1aa0()
             If fieldKey.Equals(mapping.d6vDpZ()) Then
                 displayName = mapping.ytPx1Z()
                 Exit For
@@ -174,11 +174,11 @@ Public Class RecordSearchForm
             If selectRow IsNot Nothing Then
                 ' Mapping keys are URL-encoded field names, encoded the same way as in
                 ' SearchListItemInBdc. For example, "Customer Name" becomes "Customer+Name".
-                Dim fieldKey As String = System.Web.HttpUtility.UrlEncode(yszPVZ.__nfe992a2d57fd59caf07fdf47())
-                If (yszPVZ.__nc312caf21eec4c970d231878().ContainsKey(fieldKey)) Then
-                    selectedFieldTitle = yszPVZ.ytPx1Z()
+                Dim fieldKey As String = System.Web.HttpUtility.UrlEncode(_bdcField.__nfe992a2d57fd59caf07fdf47())
+                If (_bdcField.__nc312caf21eec4c970d231878().ContainsKey(fieldKey)) Then
+                    selectedFieldTitle = _bdcField.ytPx1Z()
                     Dim binding As String
-                    Dim mappedFieldKey As String = yszPVZ.__nc312caf21eec4c970d231878()(fieldKey)
+                    Dim mappedFieldKey As String = _bdcField.__nc312caf21eec4c970d231878()(fieldKey)
                     binding = GetFieldDisplayName(mappedFieldKey)
                     ' Columns were added with the display name as their name. GetFieldDisplayName
                     ' must yield the same text here, or the cell lookup fails.
@@ -214,7 +214,7 @@ Public Class RecordSearchForm
             filterValue = searchValue
             filterFieldName = searchFieldName
 
-            searchResult = recordService.IJXup(yszPVZ, searchFieldName, searchValue, stringPrimarybdcfieldkey)
+            searchResult = recordService.IJXup(_bdcField, searchFieldName, searchValue, stringPrimarybdcfieldkey)
             If searchResult IsNot Nothing Then
                 matchCount = searchResult.Length
                 ' A Nothing result leaves the previous rows and matchCount in place.
@@ -228,9 +228,9 @@ Public Class RecordSearchForm
 
                     For Each se As Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SecondaryBdcDetails In list.SecondaryBdcValues
                         encodedFieldName = System.Web.HttpUtility.UrlEncode(se.SecondaryBdcFieldName)
-                        If yszPVZ.__nc312caf21eec4c970d231878().ContainsKey(encodedFieldName) Then
-                            selectedFieldTitle = yszPVZ.ytPx1Z()
-                            valueToBind = yszPVZ.__nc312caf21eec4c970d231878()(encodedFieldName)
+                        If _bdcField.__nc312caf21eec4c970d231878().ContainsKey(encodedFieldName) Then
+                            selectedFieldTitle = _bdcField.ytPx1Z()
+                            valueToBind = _bdcField.__nc312caf21eec4c970d231878()(encodedFieldName)
                             Dim bindingValue As String = GetFieldDisplayName(valueToBind)
                             Me.AddColumnToDataGrid(BDCRecordsDatagridView, bindingValue, bindingValue)
                         End If
@@ -253,8 +253,8 @@ Public Class RecordSearchForm
                     cellValues.Add(list.PropertyFieldKey)
                     For Each se As Pelvera.DocKIT.AllList.Updating.DocKITListManagement12.SecondaryBdcDetails In list.SecondaryBdcValues
                         encodedFieldName = System.Web.HttpUtility.UrlEncode(se.SecondaryBdcFieldName)
-                        If yszPVZ.__nc312caf21eec4c970d231878().ContainsKey(encodedFieldName) Then
-                            valueToBind = yszPVZ.__nc312caf21eec4c970d231878()(encodedFieldName)
+                        If _bdcField.__nc312caf21eec4c970d231878().ContainsKey(encodedFieldName) Then
+                            valueToBind = _bdcField.__nc312caf21eec4c970d231878()(encodedFieldName)
                             cellValues.Add(se.SecondaryBdcFieldValue)
                         End If
                     Next
