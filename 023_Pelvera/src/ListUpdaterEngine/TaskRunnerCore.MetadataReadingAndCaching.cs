@@ -166,12 +166,12 @@ namespace ListUpdaterEngine
             try
             {
                 go = new System.Collections.Generic.List<System.Data.DataColumn>();
-                mEDxvZ = new System.Data.DataTable();
+                _folderMetadataTable = new System.Data.DataTable();
                 rNk5c = new System.Data.DataTable();
                 System.Data.DataColumn dc = null;
                 // Builds one-row tables from the fixed folder and file settings. A row is added
                 // only if at least one column exists, so an empty list gives a table with no rows.
-                System.Data.DataRow dr = mEDxvZ.NewRow();
+                System.Data.DataRow dr = _folderMetadataTable.NewRow();
 
                 foreach (Pelvera.DocKIT.AllList.Updating.Model.FolderMetadata FolderMetadata in gn.FolderMetadataColumns)
                 {
@@ -179,12 +179,12 @@ namespace ListUpdaterEngine
                     dc.ColumnName = FolderMetadata.ColumnName;
                     // A repeated ColumnName makes Columns.Add throw. The catch below then logs it
                     // and returns false.
-                    mEDxvZ.Columns.Add(dc);
+                    _folderMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = FolderMetadata.Value;
                 }
                 if (gn.FolderMetadataColumns != null && gn.FolderMetadataColumns.Count > 0)
                 {
-                    mEDxvZ.Rows.Add(dr);
+                    _folderMetadataTable.Rows.Add(dr);
                 }
                 dr = rNk5c.NewRow();
                 foreach (Pelvera.DocKIT.AllList.Updating.Model.FileMetadata FileMetadata in gn.FileMetadataColumns)
@@ -199,7 +199,7 @@ namespace ListUpdaterEngine
                     rNk5c.Rows.Add(dr);
                 }
                 // go lists the folder columns first, then the file columns, in settings order.
-                foreach (System.Data.DataColumn column in mEDxvZ.Columns)
+                foreach (System.Data.DataColumn column in _folderMetadataTable.Columns)
                 {
                     go.Add(column);
                 }

@@ -798,9 +798,9 @@ namespace ListUpdaterEngine
                         result = this.ooBIY.Select(string.Format(a.y.alt(), Pelvera.Windows.Application.Text.StringFormat.Quotes(key)));
                     }
                 }
-                else if (this.ZLQ3L == a.y.ώ() && this.mEDxvZ != null && this.mEDxvZ.Rows.Count > 0)
+                else if (this.ZLQ3L == a.y.ώ() && this._folderMetadataTable != null && this._folderMetadataTable.Rows.Count > 0)
                 {
-                    result = new DataRow[1] { this.mEDxvZ.Rows[0] };
+                    result = new DataRow[1] { this._folderMetadataTable.Rows[0] };
                 }
             }
             catch (System.Exception ex)

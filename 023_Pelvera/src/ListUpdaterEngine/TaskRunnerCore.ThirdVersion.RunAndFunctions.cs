@@ -26,18 +26,18 @@ namespace ListUpdaterEngine
             try
             {
                 fm = new List<DataColumn>(); 
-                this.mEDxvZ = new System.Data.DataTable();
+                this._folderMetadataTable = new System.Data.DataTable();
                 this.rNk5c = new System.Data.DataTable();
 
                 dc = null;
 
-                dr = mEDxvZ.NewRow();
+                dr = _folderMetadataTable.NewRow();
 
                 foreach (FolderMetadata folderColumn in fl.FolderMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = folderColumn.ColumnName;
-                    mEDxvZ.Columns.Add(dc);
+                    _folderMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = folderColumn.Value;
 
                 }
@@ -45,7 +45,7 @@ namespace ListUpdaterEngine
                 // no rows.
                 if (fl.FolderMetadataColumns != null && fl.FolderMetadataColumns.Count > 0)
                 {
-                    mEDxvZ.Rows.Add(dr);
+                    _folderMetadataTable.Rows.Add(dr);
                 }
 
 
@@ -63,7 +63,7 @@ namespace ListUpdaterEngine
 
                 }
 
-                foreach (DataColumn dtc in mEDxvZ.Columns)
+                foreach (DataColumn dtc in _folderMetadataTable.Columns)
                 {
                     fm.Add(dtc);
 
