@@ -334,7 +334,7 @@ namespace ListExport
         public static SPVersion __nb51a80b70327edd44be69cbd(this ListNode node) { return node.Web.Version; }
 
         /// <summary>The lists of the web.</summary>
-        public static WebListCollection Fi3xsZ(this ListNode node)
+        public static WebListCollection GetLists(this ListNode node)
         {
             List<ExportContext> lists = new List<ExportContext>();
             foreach (SPList list in node.Web.Lists) lists.Add(new ExportContext(list));

@@ -225,12 +225,12 @@ namespace ListExport
                     }
                     else
                     {
-                        oLists = oWebinformation.Fi3xsZ();
+                        oLists = oWebinformation.GetLists();
                     }
                 }
                 else
                 {
-                    oLists = oWebinformation.Fi3xsZ();
+                    oLists = oWebinformation.GetLists();
                 }
                 #endregion
 

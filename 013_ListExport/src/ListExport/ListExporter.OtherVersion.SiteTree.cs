@@ -606,12 +606,12 @@ namespace ListExport
                     }
                     else
                     {
-                        lists = site.Fi3xsZ();
+                        lists = site.GetLists();
                     }
                 }
                 else
                 {
-                    lists = site.Fi3xsZ();
+                    lists = site.GetLists();
                 }
                 // A null list collection throws here; the outer catch logs it and returns None.
                 if (lists.Count > 0)

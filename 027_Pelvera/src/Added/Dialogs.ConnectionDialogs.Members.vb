@@ -388,8 +388,8 @@ Namespace __ncc4788e0565f8959b622c539
         End Sub
 
         ''' <summary>The web's lists.</summary>
-        Public Function Fi3xsZ() As List(Of __n91f896a55e0fb7e0201555a4)
-            Return _web.Fi3xsZ().Select(Function(list) New __n91f896a55e0fb7e0201555a4(list)).ToList()
+        Public Function GetLists() As List(Of __n91f896a55e0fb7e0201555a4)
+            Return _web.GetLists().Select(Function(list) New __n91f896a55e0fb7e0201555a4(list)).ToList()
         End Function
 
         ''' <summary>The library that holds a URL of the web, or Nothing.</summary>

@@ -38,7 +38,7 @@ Namespace __n9571a7e38acef1757c493517
         End Sub
 
         ''' <summary>The web's lists, each with its base type (1: document library).</summary>
-        Public Function Fi3xsZ() As List(Of SharedItem)
+        Public Function GetLists() As List(Of SharedItem)
             Return _site.Lists.Cast(Of Pelvera.SharePoint.Remoting.SPList)().Select(Function(list) New SharedItem(list, Url)).ToList()
         End Function
 

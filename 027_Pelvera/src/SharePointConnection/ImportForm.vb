@@ -1008,7 +1008,7 @@ Public Class ImportForm
         DestinationTreeView.Invoke(New ClearNodeNodes(AddressOf node.Nodes.Clear))
         Try
             _web.Dispose()
-            For Each list As __n9571a7e38acef1757c493517.SharedItem In _web.Fi3xsZ()
+            For Each list As __n9571a7e38acef1757c493517.SharedItem In _web.GetLists()
                 Try
                     If list.__n44743630dc4ac83e8f128480() = 1 Then
                         If Not list.oTY9vZ() Then

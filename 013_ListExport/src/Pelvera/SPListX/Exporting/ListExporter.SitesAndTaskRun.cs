@@ -45,9 +45,9 @@ namespace Pelvera.SPListX.Exporting
                     if (!string.IsNullOrEmpty(exportCondition))
                         webs = sites.__n8a6a254d3c7a65a15dbc8b2c(exportCondition);
                     else
-                        webs = sites.Fi3xsZ();
+                        webs = sites.GetLists();
                 }
-                else webs = sites.Fi3xsZ();
+                else webs = sites.GetLists();
                 // When the condition selects no sites, nothing is exported and None is returned.
                 if (webs.Count > 0)
                 {

@@ -115,7 +115,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                                             // PreviousVersions copies every version. The other
                                             // types copy a version only when haspreviousversion
                                             // accepts its index, number and time.
-                                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || haspreviousversion(startindex, version.__n75d6f53eed260574c386292f(), version.RHahvZ())) {
+                                            if (sMigrationSettings.FileOptions.VersionType == Pelvera.XPlica.Exporting.Model.FileOptions.ExportVersionType.PreviousVersions || haspreviousversion(startindex, version.__n75d6f53eed260574c386292f(), version.GetCreated())) {
                                                 sVersion = version.__n75d6f53eed260574c386292f().ToString();
                                                 sMigrationLogID = currentimportingitemid.ToString();
                                                 totalprevversions++;
@@ -270,7 +270,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
         /// </summary>
         r61hVZ.__n91f896a55e0fb7e0201555a4 FindTargetList(r61hVZ.__na657a6fa8c5435c9bef2a193 s_current_this_list_item, r61hVZ.__n91f896a55e0fb7e0201555a4 s_selected_list_item) {
             try {
-                foreach (r61hVZ.__n91f896a55e0fb7e0201555a4 item in sTargetWeb.Fi3xsZ()) {
+                foreach (r61hVZ.__n91f896a55e0fb7e0201555a4 item in sTargetWeb.GetLists()) {
                     if (string.Equals(s_selected_list_item.BYp5WZ(), item.BYp5WZ(), StringComparison.InvariantCultureIgnoreCase)) {
                         sTargetList = item;
                         break;
@@ -711,7 +711,7 @@ namespace Pelvera.XPlica.Exporting.ProcessManagement {
                         sIsMajorVersion = spversion_f.__n75d6f53eed260574c386292f().Minor == 0;
                         sVersionLevel = spversion_f.__n53024a1aa48d930a7d22293a();
                         sIsInSecondaryStorage = spversion_f.zer9I().__n0fc594b1c5bd7c30c6eac959();
-                        sModifiedTime = spversion_f.RHahvZ();
+                        sModifiedTime = spversion_f.GetCreated();
                         sItemOwner = spversion_f.zer9I().nQbPw();
                         sVersionComments = spversion_f.__n0d26c979d233b36a5ede87a3();
                         sVersionAuthor = spversion_f.__na9ab47c819acd40444456dc7();
