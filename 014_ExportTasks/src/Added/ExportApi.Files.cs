@@ -61,7 +61,7 @@ namespace ExportApi
 
         public string xWEF7() => Target.VersionString;
 
-        public string RHahvZ() => Target.Created;
+        public string GetCreated() => Target.Created;
 
         public bool JITfJ(FeatureSupported feature) => Target.HasSupport((SPItemVersionCache.FeatureSupported)feature);
 

@@ -178,7 +178,7 @@ namespace ExportTasks
                 }
                 else if (SharePointListExporter.TaskSettings.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.RangeBasedOnModifiedDate)
                 {
-                    bool inRange = task.IsWithinDateRange(SharePointListExporter.TaskSettings.FileOptions.VersionStartDate, SharePointListExporter.TaskSettings.FileOptions.VersionEndDate, zp.RHahvZ());
+                    bool inRange = task.IsWithinDateRange(SharePointListExporter.TaskSettings.FileOptions.VersionStartDate, SharePointListExporter.TaskSettings.FileOptions.VersionEndDate, zp.GetCreated());
                     if (!inRange)
                     {
                         fileStatistics.Name = StringTable.ReadTextAt33792Length84();
@@ -513,7 +513,7 @@ namespace ExportTasks
                             }
                         }
                         // The same timestamp is passed for both date arguments.
-                        ItemExporter3.RetainFileDates(targetPath, task.LocaleId, zp.RHahvZ(), zp.RHahvZ(), task.LogId);
+                        ItemExporter3.RetainFileDates(targetPath, task.LocaleId, zp.GetCreated(), zp.GetCreated(), task.LogId);
                     }
                 }
             }

@@ -104,7 +104,7 @@ namespace App.Migration
                         wPSmDZ = listItem.__naca6d4e37debfe7d592652fd();
                         itemStatus = listItem.__n53024a1aa48d930a7d22293a();
                         itemCreated = listItem.zer9I().__n0fc594b1c5bd7c30c6eac959();
-                        itemModified = listItem.RHahvZ();
+                        itemModified = listItem.GetCreated();
                         itemTitle = listItem.zer9I().nQbPw();
                         itemDisplayName = listItem.__n0d26c979d233b36a5ede87a3();
                         RRfUNZ = listItem.__n90d944290d5a871ef9c998ce();

@@ -249,7 +249,7 @@ namespace Pelvera.SPListX.Exporting
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                          ql(-1, version.__n75d6f53eed260574c386292f(), version.RHahvZ()))
+                                                          ql(-1, version.__n75d6f53eed260574c386292f(), version.GetCreated()))
                                                     {
                                                         ld = version.__n75d6f53eed260574c386292f().ToString();
                                                         jc = ot(version.__naca6d4e37debfe7d592652fd());
@@ -759,7 +759,7 @@ namespace Pelvera.SPListX.Exporting
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||    
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                ql(-1, version.__n75d6f53eed260574c386292f(), version.RHahvZ()))
+                                                ql(-1, version.__n75d6f53eed260574c386292f(), version.GetCreated()))
                                             {
 
                                                 isSkipped = false;

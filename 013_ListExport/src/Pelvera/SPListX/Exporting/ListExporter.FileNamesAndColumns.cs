@@ -346,7 +346,7 @@ namespace Pelvera.SPListX.Exporting
 						dy = ge.ToString();
 
 						createdDate = streamVersionExport.zer9I().__n0fc594b1c5bd7c30c6eac959();
-						modifiedDate = streamVersionExport.RHahvZ();
+						modifiedDate = streamVersionExport.GetCreated();
 						try
 						{
 							Lrplb();

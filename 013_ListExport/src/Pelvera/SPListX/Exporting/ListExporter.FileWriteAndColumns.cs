@@ -70,7 +70,7 @@ namespace Pelvera.SPListX.Exporting
                         // A version's created date comes from its parent file, while its modified
                         // date is the version's own.
                         sourceCreatedDate = versionItem.zer9I().__n0fc594b1c5bd7c30c6eac959();
-                        sourceModifiedDate = versionItem.RHahvZ();
+                        sourceModifiedDate = versionItem.GetCreated();
                         try
                         {
                             Lrplb();

@@ -641,7 +641,7 @@ namespace Pelvera.SPListX.Exporting
                                                 || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificVersions
                                                 || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.SpecificDateVersions
                                                     || this.fz.FileOptions.VersionType == Model.FileOptions.ExportVersionType.MajorVersions)
-                                                        && lc(-1, t_versionItemSPListX.__n75d6f53eed260574c386292f(), t_versionItemSPListX.RHahvZ()))
+                                                        && lc(-1, t_versionItemSPListX.__n75d6f53eed260574c386292f(), t_versionItemSPListX.GetCreated()))
                                             {
                                                 // Without version folders, every version goes to the
                                                 // item folder under the same name unless
