@@ -428,12 +428,12 @@ namespace ListUpdaterEngine
 			// Each message is recorded with its flag (iq, itg8QZ, RHTEP, ir, C43qHZ, GC4gBZ)
 			// before the item's outcome is decided, so it is reported even when the item is
 			// skipped.
-			GbUgKZ(iq, hj);
-			GbUgKZ(itg8QZ, qsvqbZ);
-			GbUgKZ(RHTEP, hk);
-			GbUgKZ(ir, hl);
-			GbUgKZ(C43qHZ, rEG4R);
-			GbUgKZ(GC4gBZ, hm);
+			SetErrorOrWarningMessage(iq, hj);
+			SetErrorOrWarningMessage(itg8QZ, qsvqbZ);
+			SetErrorOrWarningMessage(RHTEP, hk);
+			SetErrorOrWarningMessage(ir, hl);
+			SetErrorOrWarningMessage(C43qHZ, rEG4R);
+			SetErrorOrWarningMessage(GC4gBZ, hm);
 			// With no matching row, the prefix chosen depends on whether the item is also being
 			// rejected.
 			if (ubryP && !hi && ooBIY != null)

@@ -493,12 +493,12 @@ namespace ListUpdaterEngine
             }
             // Each message is passed with its error flag; the flag decides whether it is an error
             // or a warning.
-            GbUgKZ(el, df);
-            GbUgKZ(itg8QZ, qsvqbZ);
-            GbUgKZ(RHTEP, dg);
-            GbUgKZ(em, dh);
-            GbUgKZ(C43qHZ, rEG4R);
-            GbUgKZ(GC4gBZ, di);
+            SetErrorOrWarningMessage(el, df);
+            SetErrorOrWarningMessage(itg8QZ, qsvqbZ);
+            SetErrorOrWarningMessage(RHTEP, dg);
+            SetErrorOrWarningMessage(em, dh);
+            SetErrorOrWarningMessage(C43qHZ, rEG4R);
+            SetErrorOrWarningMessage(GC4gBZ, di);
             // When the source table exists but this item had no row, the message gets a prefix.
             // Which prefix is used depends on whether the item is still imported.
             if (((this.ubryP == true) 
