@@ -425,7 +425,7 @@ namespace ListUpdaterEngine
 					jw++;
 				}
 			}
-			// Each message is recorded with its flag (iq, itg8QZ, RHTEP, ir, C43qHZ, GC4gBZ)
+			// Each message is recorded with its flag (iq, itg8QZ, RHTEP, ir, C43qHZ, _modifiedByErrorDescription)
 			// before the item's outcome is decided, so it is reported even when the item is
 			// skipped.
 			SetErrorOrWarningMessage(iq, hj);
@@ -433,7 +433,7 @@ namespace ListUpdaterEngine
 			SetErrorOrWarningMessage(RHTEP, hk);
 			SetErrorOrWarningMessage(ir, hl);
 			SetErrorOrWarningMessage(C43qHZ, rEG4R);
-			SetErrorOrWarningMessage(GC4gBZ, hm);
+			SetErrorOrWarningMessage(_modifiedByErrorDescription, hm);
 			// With no matching row, the prefix chosen depends on whether the item is also being
 			// rejected.
 			if (ubryP && !hi && ooBIY != null)
@@ -736,7 +736,7 @@ namespace ListUpdaterEngine
 				string text6 = "";
 				hn = false;
 				hl = false;
-				GC4gBZ = "";
+				_modifiedByErrorDescription = "";
 				text6 = CheckServiceStatusForSystemDate(false, false);
 				if (string.IsNullOrEmpty(text6))
 				{

@@ -244,7 +244,7 @@ namespace ListUpdaterEngine
             RHTEP = "";
             ir = "";
             C43qHZ = "";
-            GC4gBZ = "";
+            _modifiedByErrorDescription = "";
             iu = DocKITListManagement12.SPContentApprovalStatusType.Pending;
             iv = "";
             _eventSource = new ExportEventSource();

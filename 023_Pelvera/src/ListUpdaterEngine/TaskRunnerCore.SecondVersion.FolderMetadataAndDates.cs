@@ -498,7 +498,7 @@ namespace ListUpdaterEngine
             SetErrorOrWarningMessage(RHTEP, dg);
             SetErrorOrWarningMessage(em, dh);
             SetErrorOrWarningMessage(C43qHZ, rEG4R);
-            SetErrorOrWarningMessage(GC4gBZ, di);
+            SetErrorOrWarningMessage(_modifiedByErrorDescription, di);
             // When the source table exists but this item had no row, the message gets a prefix.
             // Which prefix is used depends on whether the item is still imported.
             if (((this.ubryP == true) 
@@ -812,7 +812,7 @@ namespace ListUpdaterEngine
                 System.String modifiedError = "";
                 this.dj = false;
                 this.dh = false;
-                this.GC4gBZ = "";
+                this._modifiedByErrorDescription = "";
                 modifiedError = this.CheckServiceStatusForSystemDate(false, false);
                 if ((System.String.IsNullOrEmpty(modifiedError) == true))
                 {

@@ -224,7 +224,7 @@ namespace ListUpdaterEngine
                 }
             }
             // This mirrors the creator block, using dx/dw/dz for the values, di for the failure
-            // flag and GC4gBZ for the message.
+            // flag and _modifiedByErrorDescription for the message.
             if (this.gl.Metadata.ImportFileModifiedBy)
             {
                 int modifiedById = 0;
@@ -232,7 +232,7 @@ namespace ListUpdaterEngine
                 this.dj = false;
                 string modifiedBy = "";
                 this.di = false;
-                this.GC4gBZ = "";
+                this._modifiedByErrorDescription = "";
                 string modifiedByError = this.ix(true, false);
                 if (string.IsNullOrEmpty(modifiedByError))
                 {
@@ -382,11 +382,11 @@ namespace ListUpdaterEngine
                     {
                         if (this.dj)
                         {
-                            this.GC4gBZ = modifiedByError;
+                            this._modifiedByErrorDescription = modifiedByError;
                         }
                         else
                         {
-                            this.GC4gBZ = this.jv(a.y.aki(), modifiedByError);
+                            this._modifiedByErrorDescription = this.jv(a.y.aki(), modifiedByError);
                             this.di = true;
                         }
                     }
@@ -404,7 +404,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     this.di = true;
-                    this.GC4gBZ = this.jv(a.y.aki(), modifiedByError);
+                    this._modifiedByErrorDescription = this.jv(a.y.aki(), modifiedByError);
                 }
             }
         }
