@@ -703,19 +703,19 @@ namespace ListUpdaterEngine
                                 if (ZLQ3L == b.y.Ћ())
                                 {
                                     mu(gr);
-                                    jwXnRZ();
+                                    PrepareCustomMetadataRuleTableStructure();
                                     LDJZb();
                                 }
                                 else
                                 {
                                     // gv is cleared first so JUpVEZ can set it. If it stays empty,
-                                    // jwXnRZ runs as the fallback.
+                                    // PrepareCustomMetadataRuleTableStructure runs as the fallback.
                                     gv = "";
                                     mu(gr);
                                     JUpVEZ();
                                     if (string.IsNullOrEmpty(gv))
                                     {
-                                        jwXnRZ();
+                                        PrepareCustomMetadataRuleTableStructure();
                                     }
                                     LDJZb();
 

@@ -224,7 +224,7 @@ namespace ListUpdaterEngine
         /// passes q4CKF and is not the excluded name. The Contains check lets this run more than
         /// once without a duplicate column name exception.
         /// </summary>
-        private void jwXnRZ()
+        private void PrepareCustomMetadataRuleTableStructure()
         {
             try
             {
@@ -324,7 +324,7 @@ namespace ListUpdaterEngine
                             foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 code in gr.__nec6e1c77fb34b500939e1aa0())
                             {
                                 // Rules are matched to columns by display name. The built text
-                                // points at the suffixed internal name, which is the column jwXnRZ
+                                // points at the suffixed internal name, which is the column PrepareCustomMetadataRuleTableStructure
                                 // adds.
                                 if (code.ytPx1Z() == rule.SubRules.DisplayName)
                                 {

@@ -473,12 +473,12 @@ namespace ListUpdaterEngine
                                     if ((gp != null))
                                     {
                                         // Mode ώ resolves the key field straight away. The other
-                                        // modes run JUpVEZ first and call jwXnRZ only when gt is
+                                        // modes run JUpVEZ first and call PrepareCustomMetadataRuleTableStructure only when gt is
                                         // still empty after it.
                                         if (ZLQ3L == a.y.ώ())
                                         {
                                             ir(gp);
-                                            jwXnRZ();
+                                            PrepareCustomMetadataRuleTableStructure();
                                             ResolveKeyField();
                                         }
                                         else 
@@ -488,7 +488,7 @@ namespace ListUpdaterEngine
                                             JUpVEZ();
                                             if (string.IsNullOrEmpty(gt) )
                                             {
-                                                jwXnRZ();
+                                                PrepareCustomMetadataRuleTableStructure();
                                             }
                                             ResolveKeyField();
                                             // For any action other than CreateNew, the key field

@@ -955,7 +955,7 @@ namespace Pelvera.SPListX.Exporting
                                 // set when it has a non-empty set id, or as a plain list.
                                 if (drDtpZ != null)
                                 {
-                                    jwXnRZ();
+                                    PrepareCustomMetadataRuleTableStructure();
                                     iRmysZ = drDtpZ.__nec6e1c77fb34b500939e1aa0();
                                     b.x.jYmgP = drDtpZ.b3xyB();
                                     b.x.baf = drDtpZ.__n44743630dc4ac83e8f128480();

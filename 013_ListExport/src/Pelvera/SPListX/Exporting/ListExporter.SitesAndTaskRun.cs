@@ -81,7 +81,7 @@ namespace Pelvera.SPListX.Exporting
                                 nn(hw.FolderMetadataRules);
                                 no(hw.ItemMetadataRules);
                                 iq = string.Empty;
-                                jwXnRZ();
+                                PrepareCustomMetadataRuleTableStructure();
                                 CwoPMZ(listInfo, ref br3p0Z, true);
                                 KSsPu = listInfo.__na125081a0ea7a5c88b26f709();
                                 currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
