@@ -61,7 +61,7 @@ namespace __n9571a7e38acef1757c493517
     {
         public string __na125081a0ea7a5c88b26f709() { return _file.AbsoluteUrl; }
         public string RpBinZ() { return _file.Name; }
-        public Hashtable TqrxlZ() { return _file.ListItemProperties; }
+        public Hashtable GetListItemProperties() { return _file.ListItemProperties; }
         public DateTime __n0fc594b1c5bd7c30c6eac959() { return _file.TimeCreated; }
         public DateTime __nd0fc033fe0615cbd05cb88c8() { return _file.TimeModified; }
         public string nQbPw() { return _file.Author; }
@@ -292,7 +292,7 @@ namespace ListExport
         public static System.Globalization.DateTimeFormatInfo GetDateFormat(this ExportContext list) { return new System.Globalization.CultureInfo(list.GetLocaleId()).DateTimeFormat; }
 
         /// <summary>The list's root folder.</summary>
-        public static ExportItemInfo TsD6oZ(this ExportContext list) { return new ExportItemInfo(list.GetRootFolder()); }
+        public static ExportItemInfo RootFolder(this ExportContext list) { return new ExportItemInfo(list.GetRootFolder()); }
 
         /// <summary>A document of the list by its url.</summary>
         public static DocumentRecord LoadDocument(this ExportContext list, string url, object listId, object itemId, Dictionary<string, object> fields)
@@ -334,7 +334,7 @@ namespace ListExport
         public static SPVersion __nb51a80b70327edd44be69cbd(this ListNode node) { return node.Web.Version; }
 
         /// <summary>The lists of the web.</summary>
-        public static WebListCollection Fi3xsZ(this ListNode node)
+        public static WebListCollection GetLists(this ListNode node)
         {
             List<ExportContext> lists = new List<ExportContext>();
             foreach (SPList list in node.Web.Lists) lists.Add(new ExportContext(list));

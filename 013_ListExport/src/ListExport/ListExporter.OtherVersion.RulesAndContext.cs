@@ -231,7 +231,7 @@ namespace ListExport
                     ClearOutput();
                     // A list has no real dates or item number, so it gets the current time for
                     // both dates and 1 as its number.
-                    FillExportRow(DateTime.Now, DateTime.Now, 1.0, lstProperty.BYp5WZ(), lstProperty.TsD6oZ().__na9ab47c819acd40444456dc7(), FileExtension, FileNameWithoutExtension, ModifiedBy, lstProperty.TsD6oZ().__n8656618e6938e81df7f94dcc(), lstProperty.TsD6oZ().__n8656618e6938e81df7f94dcc(), WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, ExportStrings.ahy());
+                    FillExportRow(DateTime.Now, DateTime.Now, 1.0, lstProperty.BYp5WZ(), lstProperty.RootFolder().__na9ab47c819acd40444456dc7(), FileExtension, FileNameWithoutExtension, ModifiedBy, lstProperty.RootFolder().__n8656618e6938e81df7f94dcc(), lstProperty.RootFolder().__n8656618e6938e81df7f94dcc(), WebId, ListId, false, RelativePath, FolderDepth, ParentItemId, RelativeUrl2, FolderUrl, ItemUrl, ExportStrings.ahy());
                     string painAway = string.Empty;
 
                     MetadataRuleValidationResult metadataRuleValidationResult = EvaluateRule(out painAway, this.ListFilter, null);
@@ -551,9 +551,9 @@ namespace ListExport
                 {
                     ListId = lstProperty.__nc70b9b68fafe49b265fd7b7b().ToString();
                     WebId = lstProperty.__n44743630dc4ac83e8f128480().ToString();
-                    RelativeUrl2 = lstProperty.TsD6oZ().RelativeUrl;
+                    RelativeUrl2 = lstProperty.RootFolder().RelativeUrl;
                     ParentItemId = lstProperty.BYp5WZ();
-                    RelativePath = lstProperty.TsD6oZ().RelativeUrl;
+                    RelativePath = lstProperty.RootFolder().RelativeUrl;
                     ItemUrl = "";
                     FolderUrl = "";
                 }
@@ -720,7 +720,7 @@ namespace ListExport
             try
             {
                 Dictionary<string, string> dictFolderProps = new Dictionary<string, string>();
-                string innerXml = folderProperty.TqrxlZ()[ExportStrings.bpw()].ToString();
+                string innerXml = folderProperty.GetListItemProperties()[ExportStrings.bpw()].ToString();
                 if (innerXml.Contains(ExportStrings.bpx()))
                 {
                     string xmlStr = innerXml.Substring(innerXml.IndexOf(ExportStrings.bpx()));
@@ -737,10 +737,10 @@ namespace ListExport
                     // This assumes the root has at least two child nodes; otherwise a null
                     // reference goes to the catch block and no metadata is written.
                     XmlNodeList nodelist = xDc.DocumentElement.ChildNodes.Item(1).ChildNodes;
-                    if (ExportSettings.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                    if (ExportSettings.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                     {
-                        A8vZiZ.Close();
-                        A8vZiZ = null;
+                        MetadataFileWriter.Close();
+                        MetadataFileWriter = null;
                     }
                     string strXmlFilePath;
                     foreach (XmlElement node in nodelist)
@@ -779,13 +779,13 @@ namespace ListExport
                             }
                             dictFolderProps.Add(objMetaHeader.ytPx1Z(), xElement.InnerText);
                         }
-                        WriteItemExport(folderProperty.xmaZdZ(), folderProperty.TqrxlZ(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
+                        WriteItemExport(folderProperty.xmaZdZ(), folderProperty.GetListItemProperties(), folderProperty.__na125081a0ea7a5c88b26f709(), GenFolderXMLFilePath, listId, dictFolderProps);
                         dictFolderProps.Clear();
                     }
-                    if (ExportSettings.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                    if (ExportSettings.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                     {
-                        A8vZiZ.Close();
-                        A8vZiZ = null;
+                        MetadataFileWriter.Close();
+                        MetadataFileWriter = null;
                     }
                     // If the name is taken and masking is on, an alternate name is made. The file
                     // is written only when it does not exist yet or overwrite is allowed.

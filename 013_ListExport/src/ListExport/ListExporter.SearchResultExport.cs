@@ -297,16 +297,16 @@ namespace ListExport
                             // the checked field, and from the source file otherwise. A matching
                             // field value selects the name stored in the second field instead of
                             // the file name.
-                            if (fileVersion != null && fileVersion.zer9I().TqrxlZ()[StringTable.ReadStringAt5800Len22()] != null)
+                            if (fileVersion != null && fileVersion.zer9I().GetListItemProperties()[StringTable.ReadStringAt5800Len22()] != null)
                             {
-                                if (fileVersion.zer9I().TqrxlZ()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
-                                    extension = System.IO.Path.GetExtension(fileVersion.zer9I().TqrxlZ()[StringTable.ReadText070()].ToString());
+                                if (fileVersion.zer9I().GetListItemProperties()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
+                                    extension = System.IO.Path.GetExtension(fileVersion.zer9I().GetListItemProperties()[StringTable.ReadText070()].ToString());
                                 else
                                     extension = System.IO.Path.GetExtension(fileVersion.zer9I().RpBinZ());
                             }
 
-                            else if (sourceFileInstance.TqrxlZ()[StringTable.ReadStringAt5800Len22()] != null && sourceFileInstance.TqrxlZ()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
-                                extension = System.IO.Path.GetExtension(sourceFileInstance.TqrxlZ()[StringTable.ReadText070()].ToString());
+                            else if (sourceFileInstance.GetListItemProperties()[StringTable.ReadStringAt5800Len22()] != null && sourceFileInstance.GetListItemProperties()[StringTable.ReadStringAt5800Len22()].ToString().Equals(StringTable.ReadText069()))
+                                extension = System.IO.Path.GetExtension(sourceFileInstance.GetListItemProperties()[StringTable.ReadText070()].ToString());
                             else
                                 extension = System.IO.Path.GetExtension(sourceFileInstance.RpBinZ());
 
@@ -453,7 +453,7 @@ namespace ListExport
                 this.currentList = sourceList;
                 this.ppyWz = this.currentList.KsvQaZ();
                 this.pj = destinationUrl;
-                this.PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
+                this._listGuid = sourceList.__n75d6f53eed260574c386292f();
 
                 if (view != null)
                 {
@@ -717,7 +717,7 @@ namespace ListExport
                 this.pq = runnerCore;
                 this.po = sourceList.__na125081a0ea7a5c88b26f709();
                 this.pp = destinationUrl;
-                this.PqdTaZ = sourceList.__n75d6f53eed260574c386292f();
+                this._listGuid = sourceList.__n75d6f53eed260574c386292f();
                 this.QhSTl = parentENodePath;
 
                 this.ppyWz = this.pq.ppyWz;

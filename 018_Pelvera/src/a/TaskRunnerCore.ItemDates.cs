@@ -16,9 +16,9 @@ namespace a
         {
             System.String dateCheckMessage = "";
             System.Boolean alternateApplied = false;
-            // An empty string from nZG2jZ means the created-date checks passed. Any other text
+            // An empty string from CheckServiceStatusForSystemDate means the created-date checks passed. Any other text
             // skips the whole created block and is appended to RHTEP with gy set.
-            dateCheckMessage = nZG2jZ(false, true);
+            dateCheckMessage = CheckServiceStatusForSystemDate(false, true);
             if (dateCheckMessage == "")
             {
                 // When the import switch is off, qPBhn, gy and RHTEP are left exactly as they
@@ -221,7 +221,7 @@ namespace a
             // The second argument false selects the modified-date checks. This block follows the
             // same rules as the created block, with hd and he in place of qPBhn and hc, and gz and
             // ir in place of gy and RHTEP.
-            dateCheckMessage = nZG2jZ(false, false);
+            dateCheckMessage = CheckServiceStatusForSystemDate(false, false);
             if (dateCheckMessage == "")
             {
                 if (gf.MetadataSettings.ImportFolderModifiedDate)
@@ -386,14 +386,14 @@ namespace a
 
         /// <summary>
         /// Works out the discussion last updated date for a folder into hg, and into hf for the
-        /// ColumnValue option. Messages accumulate in LzuhVZ and failures set ubryP.
+        /// ColumnValue option. Messages accumulate in MetadataValidationMessage and failures set ubryP.
         /// </summary>
         private void SetDiscussionLastUpdatedDate(Pelvera.SharePoint.Remoting.SPFolder folder)
         {
             System.String dateCheckMessage = "";
             // The same created-date checks as for folders, SetFolderDates(false, true), gate this
             // date.
-            dateCheckMessage = nZG2jZ(false, true);
+            dateCheckMessage = CheckServiceStatusForSystemDate(false, true);
             System.Boolean alternateApplied = false;
             if (dateCheckMessage == "")
             {
@@ -538,17 +538,17 @@ namespace a
                         }
                     }
 
-                    // LzuhVZ only grows across calls and is never reset in this method.
+                    // MetadataValidationMessage only grows across calls and is never reset in this method.
                     if (!String.IsNullOrEmpty(message))
                     {
-                        LzuhVZ += message;
+                        MetadataValidationMessage += message;
 
                         if (!alternateApplied)
                         {
                             // ubryP is sticky: once true it stays true. It is set only when no
-                            // alternate was applied, and then only if LzuhVZ holds any text,
+                            // alternate was applied, and then only if MetadataValidationMessage holds any text,
                             // including text from earlier calls.
-                            ubryP = ubryP || (LzuhVZ != System.String.Empty);
+                            ubryP = ubryP || (MetadataValidationMessage != System.String.Empty);
                         }
                     }
                 }
@@ -557,20 +557,20 @@ namespace a
             {
                 // A failed date check is appended and always marks ubryP, because the check
                 // message is non-empty.
-                LzuhVZ += dateCheckMessage;
-                ubryP = ubryP || LzuhVZ != System.String.Empty;
+                MetadataValidationMessage += dateCheckMessage;
+                ubryP = ubryP || MetadataValidationMessage != System.String.Empty;
             }
         }
 
         /// <summary>
-        /// Overload with no folder. It uses the modified-date checks, nZG2jZ(false, false), and
+        /// Overload with no folder. It uses the modified-date checks, CheckServiceStatusForSystemDate(false, false), and
         /// works from the hg value already set.
         /// </summary>
         private void SetDiscussionLastUpdatedDate()
         {
             System.String dateCheckMessage = "";
             System.Boolean alternateApplied = false;
-            dateCheckMessage = nZG2jZ(false, false);
+            dateCheckMessage = CheckServiceStatusForSystemDate(false, false);
             if (dateCheckMessage == "")
             {
                 if (gf.MetadataSettings.ImportDiscussionBoardLastUpdatedDate)
@@ -686,19 +686,19 @@ namespace a
 
                     if (!String.IsNullOrEmpty(message))
                     {
-                        LzuhVZ += message;
+                        MetadataValidationMessage += message;
 
                         if (!alternateApplied)
                         {
-                            ubryP = ubryP || LzuhVZ != System.String.Empty;
+                            ubryP = ubryP || MetadataValidationMessage != System.String.Empty;
                         }
                     }
                 }
             }
             else
             {
-                LzuhVZ += dateCheckMessage;
-                ubryP = ubryP || LzuhVZ != System.String.Empty;
+                MetadataValidationMessage += dateCheckMessage;
+                ubryP = ubryP || MetadataValidationMessage != System.String.Empty;
             }
         }
         #endregion Export of list item methods
@@ -715,7 +715,7 @@ namespace a
             System.String dateCheckMessage = "";
             System.Boolean alternateApplied = false;
 
-            dateCheckMessage = nZG2jZ(true, true);
+            dateCheckMessage = CheckServiceStatusForSystemDate(true, true);
             // When kh is set and kh.czw is true, the created block runs even if the check failed.
             // In that case the check message is dropped and not logged.
             if ((dateCheckMessage == "") || (kh != null && kh.czw))
@@ -877,7 +877,7 @@ namespace a
 
             // The modified block has no kh.czw bypass, so any check failure skips it and is logged
             // to ir.
-            dateCheckMessage = nZG2jZ(true, false);
+            dateCheckMessage = CheckServiceStatusForSystemDate(true, false);
             if (dateCheckMessage == "")
             {
                 if (gf.MetadataSettings.ImportFileModifiedDate)

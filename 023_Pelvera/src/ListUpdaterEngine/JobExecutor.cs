@@ -21,7 +21,7 @@ namespace ListUpdaterEngine
 
     /// <summary>
     /// Applies a bulk update's metadata to document library folders and files. Methods here record
-    /// problems by merging messages into LzuhVZ and raising ubryP, and they report through fields
+    /// problems by merging messages into MetadataValidationMessage and raising ubryP, and they report through fields
     /// (fd, fw, ec, ey, ez) rather than return values.
     /// </summary>
     public class JobExecutor : JobExecutorAllList, IJobExecution
@@ -215,8 +215,8 @@ namespace ListUpdaterEngine
                     // The message is merged into the running folder log even when a fallback
                     // resolved the account, so the note about the substitution still gets
                     // reported.
-                    this.LzuhVZ = this.kp(this.LzuhVZ, errorMessage);
-                    this.ubryP = this.ubryP || (this.LzuhVZ != string.Empty);
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, errorMessage);
+                    this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
                     {
                         FieldDefinition createdByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.έ());
@@ -372,8 +372,8 @@ namespace ListUpdaterEngine
                             }
                         }
                     }
-                    this.LzuhVZ = this.kp(this.LzuhVZ, errorMessage);
-                    this.ubryP = this.ubryP || (this.LzuhVZ != string.Empty);
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, errorMessage);
+                    this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                     if (folder.KsvQaZ().__n3bb7b983834f2523ff7a01f9())
                     {
                         FieldDefinition modifiedByField = this.fq.__nec6e1c77fb34b500939e1aa0().__ne4c57ab5376b93f4b1464415(u.ΰ());
@@ -391,8 +391,8 @@ namespace ListUpdaterEngine
             {
                 // Validation failed, so only the validation text is logged and neither user field
                 // is touched.
-                this.LzuhVZ = this.kp(this.LzuhVZ, validationMessage);
-                this.ubryP = this.ubryP || this.LzuhVZ != string.Empty;
+                this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, validationMessage);
+                this.ubryP = this.ubryP || this.MetadataValidationMessage != string.Empty;
             }
         }
 
@@ -435,8 +435,8 @@ namespace ListUpdaterEngine
                         }
                         // A choice value counts as empty after removing every u.ajs() and
                         // trimming. It counts as missing only when the field has no default
-                        // (rtMrnZ empty).
-                        if (isContentTypeField && (((this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true) && ((field.rtMrnZ() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
+                        // (GetDefaultValue empty).
+                        if (isContentTypeField && (((this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true) && ((field.GetDefaultValue() == string.Empty) && (fieldValue.Replace(u.ajs(), "").Trim() == string.Empty))))
                         {
                             requiredValueMissing = true;
                             messages.AppendLine(u.zh() + field.ytPx1Z() + u.ajt());
@@ -454,7 +454,7 @@ namespace ListUpdaterEngine
                         if (isContentTypeField)
                         {
                             bool isRequired = (this.fw == null) ? field.__nebf296fcac8fda7c76028b0c() : true;
-                            if ((isRequired && (field.rtMrnZ() == string.Empty)) && (fieldValue == string.Empty))
+                            if ((isRequired && (field.GetDefaultValue() == string.Empty)) && (fieldValue == string.Empty))
                             {
                                 requiredValueMissing = true;
                                 messages.AppendLine(u.zh() + field.ytPx1Z() + u.ajt());
@@ -601,8 +601,8 @@ namespace ListUpdaterEngine
 
                     case ContentTypeOptions.UseTemplateProperty:
                         // ku evaluates the u.ajf() template function against row fe and returns
-                        // extra detail in TEThVZ, which this overload does not report.
-                        string functionContentType = this.ku(u.ajf(), this.fe, false, out this.TEThVZ);
+                        // extra detail in _FunctionerrorMessage, which this overload does not report.
+                        string functionContentType = this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage);
                         this.rZnm3Z(functionContentType, ContentTypeSource.Function);
                         this.fd = this.dNslmZ(file, functionContentType);
                         break;
@@ -700,12 +700,12 @@ namespace ListUpdaterEngine
                             break;
 
                         case ContentTypeOptions.UseTemplateProperty:
-                            functionContentType = this.ku(u.ajf(), this.fe, false, out this.TEThVZ);
+                            functionContentType = this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage);
                             this.rZnm3Z(functionContentType, ContentTypeSource.Function);
                             this.fd = this.dNslmZ(item, functionContentType, isFolder);
-                            // Adds the template function's detail (TEThVZ) to the message using
+                            // Adds the template function's detail (_FunctionerrorMessage) to the message using
                             // the u.ajg() format. This also happens when dNslmZ succeeded.
-                            this.fd = string.Format(u.ajg(), this.fd, this.TEThVZ);
+                            this.fd = string.Format(u.ajg(), this.fd, this._FunctionerrorMessage);
                             break;
 
                         case ContentTypeOptions.LookupRowColumnValue:
@@ -748,8 +748,8 @@ namespace ListUpdaterEngine
                             this.fd = this.fd + u.ajl();
                         }
                     }
-                    this.LzuhVZ = this.kp(this.LzuhVZ, this.fd);
-                    this.ubryP = this.ubryP || (this.LzuhVZ != string.Empty);
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, this.fd);
+                    this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                 }
                 else
                 {
@@ -770,8 +770,8 @@ namespace ListUpdaterEngine
                             break;
 
                         case ContentTypeOptions.UseTemplateProperty:
-                            this.fd = this.dNslmZ(item, this.ku(u.ajf(), this.fe, false, out this.TEThVZ), isFolder);
-                            this.fd = string.Format(u.ajg(), this.fd, this.TEThVZ);
+                            this.fd = this.dNslmZ(item, this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage), isFolder);
+                            this.fd = string.Format(u.ajg(), this.fd, this._FunctionerrorMessage);
                             break;
 
                         case ContentTypeOptions.LookupRowColumnValue:
@@ -809,8 +809,8 @@ namespace ListUpdaterEngine
                             this.fd = this.fd + u.ajl();
                         }
                     }
-                    this.LzuhVZ = this.kp(this.LzuhVZ, this.fd);
-                    this.ubryP = this.ubryP || (this.LzuhVZ != string.Empty);
+                    this.MetadataValidationMessage = this.kp(this.MetadataValidationMessage, this.fd);
+                    this.ubryP = this.ubryP || (this.MetadataValidationMessage != string.Empty);
                 }
             }
             catch (Exception exception)
@@ -841,10 +841,10 @@ namespace ListUpdaterEngine
                         break;
 
                     case ContentTypeOptions.UseTemplateProperty:
-                        functionContentType = this.ku(u.ajf(), this.fe, false, out this.TEThVZ);
+                        functionContentType = this.ku(u.ajf(), this.fe, false, out this._FunctionerrorMessage);
                         this.rZnm3Z(functionContentType, ContentTypeSource.Function);
                         this.fd = this.dNslmZ(folder, functionContentType);
-                        this.fd = string.Format(u.ajg(), this.fd, this.TEThVZ);
+                        this.fd = string.Format(u.ajg(), this.fd, this._FunctionerrorMessage);
                         break;
 
                     case ContentTypeOptions.LookupRowColumnValue:

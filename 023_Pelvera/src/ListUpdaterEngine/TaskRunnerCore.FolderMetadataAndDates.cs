@@ -14,7 +14,7 @@ namespace ListUpdaterEngine
 		/// <summary>
 		/// Applies folder metadata for one item from its matching spreadsheet row: content type,
 		/// row-driven values, created/modified dates, authors, approval status, then any mapped
-		/// columns of two further types. Each step appends its errors to LzuhVZ and raises ubryP,
+		/// columns of two further types. Each step appends its errors to MetadataValidationMessage and raises ubryP,
 		/// so errors from earlier steps are kept rather than replaced.
 		/// </summary>
 		private void ApplyFolderMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
@@ -73,8 +73,8 @@ namespace ListUpdaterEngine
 				{
 					string value = string.Empty;
 					value = PZzPXZ(e, it, out hh);
-					LzuhVZ = lf(LzuhVZ, value);
-					ubryP = (ubryP || LzuhVZ != string.Empty);
+					MetadataValidationMessage = lf(MetadataValidationMessage, value);
+					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
 				if (ZLQ3L == b.y.Ћ())
 				{
@@ -231,7 +231,7 @@ namespace ListUpdaterEngine
 				}
 				// Each of the two passes below runs only when at least one mapped column in hd has
 				// the matching type name; tgfWZ and Y3zlt then append any errors to the same
-				// LzuhVZ.
+				// MetadataValidationMessage.
 				bool flag = false;
 				if (hd != null)
 				{
@@ -248,8 +248,8 @@ namespace ListUpdaterEngine
 				{
 					string value2 = string.Empty;
 					value2 = tgfWZ(e, it, out hh);
-					LzuhVZ = lf(LzuhVZ, value2);
-					ubryP = (ubryP || LzuhVZ != string.Empty);
+					MetadataValidationMessage = lf(MetadataValidationMessage, value2);
+					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
 				bool flag2 = false;
 				if (hd != null)
@@ -267,8 +267,8 @@ namespace ListUpdaterEngine
 				{
 					string value3 = string.Empty;
 					value3 = Y3zlt(e, it, out hh);
-					LzuhVZ = lf(LzuhVZ, value3);
-					ubryP = (ubryP || LzuhVZ != string.Empty);
+					MetadataValidationMessage = lf(MetadataValidationMessage, value3);
+					ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 				}
 			}
 			array = null;
@@ -278,9 +278,9 @@ namespace ListUpdaterEngine
 		{
 			// Ends the accumulated error text with a separator before adding required-column
 			// errors.
-			if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(b.y.aay()))
+			if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(b.y.aay()))
 			{
-				LzuhVZ += b.y.agp();
+				MetadataValidationMessage += b.y.agp();
 			}
 			try
 			{
@@ -292,15 +292,15 @@ namespace ListUpdaterEngine
 						// set, has no default, is not already mapped in gs.bbn and its value on
 						// the item is empty. Each missing attribute sets hh, which makes mt reject
 						// the item.
-						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.d6vDpZ()) && value.rtMrnZ() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.d6vDpZ()))
+						if (value != null && value.q4CKF() && gu.__n52f93d682d7c9df3b8bd9705.Contains(value.d6vDpZ()) && value.GetDefaultValue() == string.Empty && !gs.bbn.ContainsValue(value) && e != null && IsAttributeValueEmpty(e, value.d6vDpZ()))
 						{
 							hh = true;
-							if (LzuhVZ != string.Empty && !LzuhVZ.EndsWith(b.y.aay()))
+							if (MetadataValidationMessage != string.Empty && !MetadataValidationMessage.EndsWith(b.y.aay()))
 							{
-								LzuhVZ += b.y.aay();
+								MetadataValidationMessage += b.y.aay();
 							}
-							LzuhVZ = LzuhVZ + b.y.adk() + value.ytPx1Z() + b.y.agq();
-							ubryP = (ubryP || LzuhVZ != string.Empty);
+							MetadataValidationMessage = MetadataValidationMessage + b.y.adk() + value.ytPx1Z() + b.y.agq();
+							ubryP = (ubryP || MetadataValidationMessage != string.Empty);
 						}
 					}
 				}
@@ -324,7 +324,7 @@ namespace ListUpdaterEngine
 			bool result = true;
 			try
 			{
-				result = (e.TqrxlZ()[h] == null || string.IsNullOrEmpty(e.TqrxlZ()[h].ToString()));
+				result = (e.GetListItemProperties()[h] == null || string.IsNullOrEmpty(e.GetListItemProperties()[h].ToString()));
 			}
 			catch (Exception ex)
 			{
@@ -425,29 +425,29 @@ namespace ListUpdaterEngine
 					jw++;
 				}
 			}
-			// Each message is recorded with its flag (iq, approvalStatusError, RHTEP, ir, C43qHZ, GC4gBZ)
+			// Each message is recorded with its flag (iq, approvalStatusError, RHTEP, ir, C43qHZ, _modifiedByErrorDescription)
 			// before the item's outcome is decided, so it is reported even when the item is
 			// skipped.
-			GbUgKZ(iq, hj);
-			GbUgKZ(approvalStatusError, qsvqbZ);
-			GbUgKZ(RHTEP, hk);
-			GbUgKZ(ir, hl);
-			GbUgKZ(C43qHZ, rEG4R);
-			GbUgKZ(GC4gBZ, hm);
+			SetErrorOrWarningMessage(iq, hj);
+			SetErrorOrWarningMessage(approvalStatusError, qsvqbZ);
+			SetErrorOrWarningMessage(RHTEP, hk);
+			SetErrorOrWarningMessage(ir, hl);
+			SetErrorOrWarningMessage(C43qHZ, rEG4R);
+			SetErrorOrWarningMessage(_modifiedByErrorDescription, hm);
 			// With no matching row, the prefix chosen depends on whether the item is also being
 			// rejected.
 			if (ubryP && !hi && ooBIY != null)
 			{
 				if (!hf || hh || hg)
 				{
-					LzuhVZ = lf(b.y.agj(), LzuhVZ);
+					MetadataValidationMessage = lf(b.y.agj(), MetadataValidationMessage);
 				}
 				else
 				{
-					LzuhVZ = lf(b.y.agk(), LzuhVZ);
+					MetadataValidationMessage = lf(b.y.agk(), MetadataValidationMessage);
 				}
 			}
-			if (ubryP && LzuhVZ != string.Empty)
+			if (ubryP && MetadataValidationMessage != string.Empty)
 			{
 				// gj is set only when row-related errors occur for an item that did match a row.
 				if (!gj && hi)
@@ -458,8 +458,8 @@ namespace ListUpdaterEngine
 				{
 					xmw2z += b.y.aay();
 				}
-				xmw2z = xmw2z + b.y.agl() + LzuhVZ;
-				ne(it, LzuhVZ);
+				xmw2z = xmw2z + b.y.agl() + MetadataValidationMessage;
+				ne(it, MetadataValidationMessage);
 			}
 			if (!hf || yVWHu)
 			{
@@ -468,14 +468,14 @@ namespace ListUpdaterEngine
 				return false;
 			}
 			// A missing required value overrides any earlier status with -800, increments ju and
-			// clears XxJjXZ.
+			// clears errorDetails.
 			if (hh)
 			{
 				ju++;
 				bWxRE = -800;
 				jl = b.y.agm();
 				xmw2z = b.y.agn();
-				XxJjXZ = string.Empty;
+				errorDetails = string.Empty;
 				ZmeCY();
 				eaBt();
 				return false;
@@ -537,7 +537,7 @@ namespace ListUpdaterEngine
 
 		/// <summary>
 		/// Sets the created date and then the modified date; the two blocks follow the same steps.
-		/// If the preliminary check nZG2jZ returns text, it is reported as a warning and the option
+		/// If the preliminary check CheckServiceStatusForSystemDate returns text, it is reported as a warning and the option
 		/// switch is skipped.
 		/// </summary>
 		private void ApplyFolderDateMetadata(__n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a e)
@@ -549,7 +549,7 @@ namespace ListUpdaterEngine
 				hn = false;
 				hk = false;
 				RHTEP = "";
-				text2 = nZG2jZ(false, true);
+				text2 = CheckServiceStatusForSystemDate(false, true);
 				if (string.IsNullOrEmpty(text2))
 				{
 					switch (gn.Metadata.FolderCreatedDateOptions)
@@ -736,8 +736,8 @@ namespace ListUpdaterEngine
 				string text6 = "";
 				hn = false;
 				hl = false;
-				GC4gBZ = "";
-				text6 = nZG2jZ(false, false);
+				_modifiedByErrorDescription = "";
+				text6 = CheckServiceStatusForSystemDate(false, false);
 				if (string.IsNullOrEmpty(text6))
 				{
 					switch (gn.Metadata.FolderModifiedDateOptions)

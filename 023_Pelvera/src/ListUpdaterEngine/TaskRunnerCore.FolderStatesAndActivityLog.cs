@@ -621,7 +621,7 @@ namespace ListUpdaterEngine
         {
             get
             {
-                return this.C2TRfZ;
+                return this._eventSource;
             }
         }
 
@@ -838,7 +838,7 @@ namespace ListUpdaterEngine
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
                         , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
-                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.XxJjXZ)
+                        , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails)
                         );
                     iw.Flush();
                     // A negative error number or a non-empty error text counts as a failure; it
@@ -861,7 +861,7 @@ namespace ListUpdaterEngine
                     this.nk();
                     jl = string.Empty;
                     xmw2z = string.Empty;
-                    XxJjXZ = string.Empty;
+                    errorDetails = string.Empty;
                 }
             }
             catch (Exception e)
@@ -896,7 +896,7 @@ namespace ListUpdaterEngine
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jl)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jo)
                     , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.jp)
-                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.XxJjXZ));
+                    , Pelvera.Windows.Application.Text.StringFormat.DoubleQuotes(this.errorDetails));
                     ix.Flush();
                 }
             }
@@ -980,7 +980,7 @@ namespace ListUpdaterEngine
             
             // reset error log columns
             xmw2z = string.Empty;
-            XxJjXZ = string.Empty;
+            errorDetails = string.Empty;
             jl = string.Empty;
             this.jm = System.DateTime.Now;
         }
@@ -1011,7 +1011,7 @@ namespace ListUpdaterEngine
                 string warningTextInfo = String.Format(Queries.ExportTraceText, jw.ToString(), jv.ToString());
                 string errorTextInfo = String.Format(Queries.ExportTraceText, ju.ToString(), jt.ToString());
 
-                this.C2TRfZ.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.Wu0LBZ, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
+                this._eventSource.__nb394c3d17d2110ec285b16dc(this.jj, (int)this.Wu0LBZ, nextPercentage, successTextInfo, errorTextInfo, warningTextInfo, percentageStatus, 2);
             }
             catch (Exception e)
             {
@@ -1043,7 +1043,7 @@ namespace ListUpdaterEngine
                         _exportFile = exportObject as __n9571a7e38acef1757c493517.__na01460f4534938b7c36e111a;
                         // When the file equals gr's own item, the values come from gr, and jn is
                         // set only in this branch.
-                        if (_exportFile.Equals(gr.TsD6oZ()))        // sharepoint model
+                        if (_exportFile.Equals(gr.RootFolder()))        // sharepoint model
                         {
                             jo = this.gr.KsvQaZ().__n35486bd99d56c30be7b46863();
                             jp = this.gr.BYp5WZ();
@@ -1057,7 +1057,7 @@ namespace ListUpdaterEngine
                             // because Trim is called on it.
                             if (string.IsNullOrEmpty(gy.Trim()) == false)
                             {
-                                jp = (_exportFile.TqrxlZ() != null) ? _exportFile.TqrxlZ()[gy].ToString() : string.Empty;                                
+                                jp = (_exportFile.GetListItemProperties() != null) ? _exportFile.GetListItemProperties()[gy].ToString() : string.Empty;                                
                             }
                             if(string.IsNullOrEmpty(jp))
                             {
@@ -1071,7 +1071,7 @@ namespace ListUpdaterEngine
                         jo = _exportFolder.__nd8854e557838932bfe799d76().__na125081a0ea7a5c88b26f709(); 
                         if (string.IsNullOrEmpty(gy.Trim()) == false)
                         {
-                            jp = (_exportFolder.TqrxlZ() != null) ? _exportFolder.TqrxlZ()[gy].ToString() : string.Empty;
+                            jp = (_exportFolder.GetListItemProperties() != null) ? _exportFolder.GetListItemProperties()[gy].ToString() : string.Empty;
                         }
                         if (string.IsNullOrEmpty(jp))
                         {
@@ -1094,7 +1094,7 @@ namespace ListUpdaterEngine
         }
 
         /// <summary>
-        /// This method is used to append the given error description to the xmw2z and xxjjxz variables to be written to the error log
+        /// This method is used to append the given error description to the xmw2z and errorDetails variables to be written to the error log
         /// </summary>
         /// <param name="message">message</param>
         /// <param name="bAppendNewLine">bAppendNewLine</param>
@@ -1118,17 +1118,17 @@ namespace ListUpdaterEngine
                 }
                 else
                 {
-                    // Otherwise the message goes to XxJjXZ on its own line, indented by two spaces
+                    // Otherwise the message goes to errorDetails on its own line, indented by two spaces
                     // unless it already starts with them.
-                    if (!string.IsNullOrEmpty(XxJjXZ))
+                    if (!string.IsNullOrEmpty(errorDetails))
                     {
-                        XxJjXZ +=  System.Environment.NewLine;
+                        errorDetails +=  System.Environment.NewLine;
                     }
                     if (!message.StartsWith("  "))
                     {
                         message = "  " + message;
                     }
-                    XxJjXZ += message;
+                    errorDetails += message;
                 }
             }
         }

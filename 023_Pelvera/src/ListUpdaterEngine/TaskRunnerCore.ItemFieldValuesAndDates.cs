@@ -202,16 +202,16 @@ namespace ListUpdaterEngine
                             if (string.Equals(mapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 row[mapping.Source].ToString().Trim();
-                                sourceValue = li(column.ColumnName, row, out TEThVZ);
-                                if (string.IsNullOrEmpty(TEThVZ))
+                                sourceValue = li(column.ColumnName, row, out _FunctionerrorMessage);
+                                if (string.IsNullOrEmpty(_FunctionerrorMessage))
                                 {
                                     break;
                                 }
 
-                                // Only a non-empty TEThVZ from li adds the destination entry to
+                                // Only a non-empty _FunctionerrorMessage from li adds the destination entry to
                                 // values. Either way the loop stops at the first mapping whose
                                 // destination matches this column.
-                                values.Append(b.y.adx() + mapping.Destination + b.y.ady() + TEThVZ);
+                                values.Append(b.y.adx() + mapping.Destination + b.y.ady() + _FunctionerrorMessage);
                                 break;
                             }
 
@@ -354,9 +354,9 @@ namespace ListUpdaterEngine
                 hk = false;
                 RHTEP = "";
                 DateTime baseDate = DateTime.MinValue;
-                // A non-empty result from nZG2jZ skips all created-date handling. The error is
+                // A non-empty result from CheckServiceStatusForSystemDate skips all created-date handling. The error is
                 // only recorded in the else branch.
-                createdError = this.nZG2jZ(true, true);
+                createdError = this.CheckServiceStatusForSystemDate(true, true);
 
                 if (string.IsNullOrEmpty(createdError))
                 {
@@ -552,7 +552,7 @@ namespace ListUpdaterEngine
                 ir = "";
                 // The second argument false selects the modified-date check. A non-empty result
                 // skips this part and is recorded in the else branch.
-                modifiedError = this.nZG2jZ(true, false);
+                modifiedError = this.CheckServiceStatusForSystemDate(true, false);
                 if (string.IsNullOrEmpty(modifiedError))
                 {
                     switch (gn.Metadata.FileModifiedDateOptions)

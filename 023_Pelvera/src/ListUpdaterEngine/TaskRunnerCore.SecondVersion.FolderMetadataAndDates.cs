@@ -78,13 +78,13 @@ namespace ListUpdaterEngine
                 }
                 System.String rowMessage;
                 // Row-driven values are only read when a row was matched. Any message is appended
-                // to LzuhVZ, and a non-empty LzuhVZ marks the item as having warnings.
+                // to MetadataValidationMessage, and a non-empty MetadataValidationMessage marks the item as having warnings.
                 if (((this.de 
                             && (this.en != null)))) {
                     rowMessage = PZzPXZ(e, this.en, out this.dd);
-                    this.LzuhVZ = jv(this.LzuhVZ, rowMessage);
+                    this.MetadataValidationMessage = jv(this.MetadataValidationMessage, rowMessage);
                     this.ubryP = ((this.ubryP 
-                                || (this.LzuhVZ != string.Empty)));
+                                || (this.MetadataValidationMessage != string.Empty)));
                 }
                 if ((ZLQ3L == a.y.ώ()))
                 {
@@ -282,9 +282,9 @@ namespace ListUpdaterEngine
                     {
                         // This is called even when en is null, when no source row matched.
                         firstColumnMessage = tgfWZ(e, this.en, out this.dd);
-                        this.LzuhVZ = jv(this.LzuhVZ, firstColumnMessage);
+                        this.MetadataValidationMessage = jv(this.MetadataValidationMessage, firstColumnMessage);
                         this.ubryP = ((this.ubryP 
-                                    || (this.LzuhVZ != string.Empty)));
+                                    || (this.MetadataValidationMessage != string.Empty)));
                     }
                     System.String secondColumnMessage = "";
                     System.Boolean secondColumnTypeFound = false;
@@ -302,9 +302,9 @@ namespace ListUpdaterEngine
                     if ((secondColumnTypeFound == true))
                     {
                         secondColumnMessage = Y3zlt(e, this.en, out this.dd);
-                        this.LzuhVZ = jv(this.LzuhVZ, secondColumnMessage);
+                        this.MetadataValidationMessage = jv(this.MetadataValidationMessage, secondColumnMessage);
                         this.ubryP = ((this.ubryP 
-                                    || (this.LzuhVZ != string.Empty)));
+                                    || (this.MetadataValidationMessage != string.Empty)));
                     }
                 }
             }
@@ -318,10 +318,10 @@ namespace ListUpdaterEngine
         {
             // Terminates any earlier message before more text is added, so each entry stays
             // separate.
-            if (((this.LzuhVZ != string.Empty) 
-                        && (false == this.LzuhVZ.EndsWith(a.y.ε()))))
+            if (((this.MetadataValidationMessage != string.Empty) 
+                        && (false == this.MetadataValidationMessage.EndsWith(a.y.ε()))))
             {
-                this.LzuhVZ = (this.LzuhVZ + a.y.aag());
+                this.MetadataValidationMessage = (this.MetadataValidationMessage + a.y.aag());
             }
             try
             {
@@ -330,26 +330,26 @@ namespace ListUpdaterEngine
                     foreach (__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339 mappedColumn in this.gp.__nec6e1c77fb34b500939e1aa0())
                     {
                         // A column is checked only if it is non-null, q4CKF() is true, it is
-                        // listed in gs, rtMrnZ() is empty, and it is not already a value in
+                        // listed in gs, GetDefaultValue() is empty, and it is not already a value in
                         // gq.ayi.
                         if (((((mappedColumn != null) 
                                         && (mappedColumn.q4CKF() == true)) 
                                         && (((this.gs.__n52f93d682d7c9df3b8bd9705.Contains(mappedColumn.d6vDpZ()) == true) 
-                                        && (string.Equals(mappedColumn.rtMrnZ(), string.Empty, StringComparison.Ordinal) == true)))) 
+                                        && (string.Equals(mappedColumn.GetDefaultValue(), string.Empty, StringComparison.Ordinal) == true)))) 
                                         && (this.gq.ayi.ContainsValue(mappedColumn) == false)))
                         {
                             if (((e != null) 
                                         && (this.IsFieldValueEmpty(e, mappedColumn.d6vDpZ()) == true)))
                             {
                                 this.dd = true;
-                                if (((this.LzuhVZ != string.Empty) 
-                                            && (false == this.LzuhVZ.EndsWith(a.y.ε()))))
+                                if (((this.MetadataValidationMessage != string.Empty) 
+                                            && (false == this.MetadataValidationMessage.EndsWith(a.y.ε()))))
                                 {
-                                    this.LzuhVZ = (this.LzuhVZ + a.y.ε());
+                                    this.MetadataValidationMessage = (this.MetadataValidationMessage + a.y.ε());
                                 }
-                                this.LzuhVZ = (this.LzuhVZ + (a.y.ys() + (mappedColumn.ytPx1Z() + a.y.alk())));
+                                this.MetadataValidationMessage = (this.MetadataValidationMessage + (a.y.ys() + (mappedColumn.ytPx1Z() + a.y.alk())));
                                 this.ubryP = ((this.ubryP 
-                                            || (this.LzuhVZ != string.Empty)));
+                                            || (this.MetadataValidationMessage != string.Empty)));
                             }
                         }
                     }
@@ -376,8 +376,8 @@ namespace ListUpdaterEngine
             System.Boolean isEmpty = true;
             try
             {
-                isEmpty = ((((null == e.TqrxlZ()[fieldName]) 
-                            || (System.String.IsNullOrEmpty(e.TqrxlZ()[fieldName].ToString()) == true)) 
+                isEmpty = ((((null == e.GetListItemProperties()[fieldName]) 
+                            || (System.String.IsNullOrEmpty(e.GetListItemProperties()[fieldName].ToString()) == true)) 
                             == true));
             }
             catch (System.Exception ex)
@@ -493,12 +493,12 @@ namespace ListUpdaterEngine
             }
             // Each message is passed with its error flag; the flag decides whether it is an error
             // or a warning.
-            GbUgKZ(el, df);
-            GbUgKZ(approvalStatusError, qsvqbZ);
-            GbUgKZ(RHTEP, dg);
-            GbUgKZ(em, dh);
-            GbUgKZ(C43qHZ, rEG4R);
-            GbUgKZ(GC4gBZ, di);
+            SetErrorOrWarningMessage(el, df);
+            SetErrorOrWarningMessage(approvalStatusError, qsvqbZ);
+            SetErrorOrWarningMessage(RHTEP, dg);
+            SetErrorOrWarningMessage(em, dh);
+            SetErrorOrWarningMessage(C43qHZ, rEG4R);
+            SetErrorOrWarningMessage(_modifiedByErrorDescription, di);
             // When the source table exists but this item had no row, the message gets a prefix.
             // Which prefix is used depends on whether the item is still imported.
             if (((this.ubryP == true) 
@@ -507,14 +507,14 @@ namespace ListUpdaterEngine
                 if (((this.db == false) 
                             || ((this.dd == true) 
                             || (this.dc == true)))) {
-                    this.LzuhVZ = jv(a.y.alf(), this.LzuhVZ);
+                    this.MetadataValidationMessage = jv(a.y.alf(), this.MetadataValidationMessage);
                 }
                 else {
-                    this.LzuhVZ = jv(a.y.alg(), this.LzuhVZ);
+                    this.MetadataValidationMessage = jv(a.y.alg(), this.MetadataValidationMessage);
                 }
             }
             if (((this.ubryP == true) 
-                        && (this.LzuhVZ != string.Empty)))
+                        && (this.MetadataValidationMessage != string.Empty)))
             {
                 // gh is set once and stays true; it only becomes true for items with a matched
                 // row.
@@ -530,8 +530,8 @@ namespace ListUpdaterEngine
                 {
                     this.xmw2z = (this.xmw2z + a.y.ε());
                 }
-                this.xmw2z = (this.xmw2z + (a.y.alh() + this.LzuhVZ));
-                jc(this.en, this.LzuhVZ);
+                this.xmw2z = (this.xmw2z + (a.y.alh() + this.MetadataValidationMessage));
+                jc(this.en, this.MetadataValidationMessage);
             }
             // yVWHu forces a skip even when the rules allow import.
             if (((this.db == false) 
@@ -549,7 +549,7 @@ namespace ListUpdaterEngine
                     this.bWxRE = -800;
                     this.ff = a.y.ack();
                     this.xmw2z = a.y.ali();
-                    this.XxJjXZ = string.Empty;
+                    this.errorDetails = string.Empty;
                     this.ZmeCY();
                     this.eaBt();
                     return false;
@@ -638,7 +638,7 @@ namespace ListUpdaterEngine
                 this.dj = false;
                 this.dg = false;
                 this.RHTEP = "";
-                createdError = this.nZG2jZ(false, true);
+                createdError = this.CheckServiceStatusForSystemDate(false, true);
                 if ((System.String.IsNullOrEmpty(createdError) == true))
                 {
                     switch (this.gl.Metadata.FolderCreatedDateOptions)
@@ -812,8 +812,8 @@ namespace ListUpdaterEngine
                 System.String modifiedError = "";
                 this.dj = false;
                 this.dh = false;
-                this.GC4gBZ = "";
-                modifiedError = this.nZG2jZ(false, false);
+                this._modifiedByErrorDescription = "";
+                modifiedError = this.CheckServiceStatusForSystemDate(false, false);
                 if ((System.String.IsNullOrEmpty(modifiedError) == true))
                 {
                     switch (this.gl.Metadata.FolderModifiedDateOptions)

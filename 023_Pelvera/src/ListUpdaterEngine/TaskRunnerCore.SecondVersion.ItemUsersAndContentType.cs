@@ -224,7 +224,7 @@ namespace ListUpdaterEngine
                 }
             }
             // This mirrors the creator block, using dx/dw/dz for the values, di for the failure
-            // flag and GC4gBZ for the message.
+            // flag and _modifiedByErrorDescription for the message.
             if (this.gl.Metadata.ImportFileModifiedBy)
             {
                 int modifiedById = 0;
@@ -232,7 +232,7 @@ namespace ListUpdaterEngine
                 this.dj = false;
                 string modifiedBy = "";
                 this.di = false;
-                this.GC4gBZ = "";
+                this._modifiedByErrorDescription = "";
                 string modifiedByError = this.ix(true, false);
                 if (string.IsNullOrEmpty(modifiedByError))
                 {
@@ -382,11 +382,11 @@ namespace ListUpdaterEngine
                     {
                         if (this.dj)
                         {
-                            this.GC4gBZ = modifiedByError;
+                            this._modifiedByErrorDescription = modifiedByError;
                         }
                         else
                         {
-                            this.GC4gBZ = this.jv(a.y.aki(), modifiedByError);
+                            this._modifiedByErrorDescription = this.jv(a.y.aki(), modifiedByError);
                             this.di = true;
                         }
                     }
@@ -404,7 +404,7 @@ namespace ListUpdaterEngine
                 else
                 {
                     this.di = true;
-                    this.GC4gBZ = this.jv(a.y.aki(), modifiedByError);
+                    this._modifiedByErrorDescription = this.jv(a.y.aki(), modifiedByError);
                 }
             }
         }
@@ -439,13 +439,13 @@ namespace ListUpdaterEngine
                             this.el = this.ApplyContentType(itemUpdate, this.gl.Metadata.FolderContentType, isFolder);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Function:
-                            contentTypeName = this.jy(this.gl.Metadata.FolderContentType, this.en, out this.TEThVZ);
+                            contentTypeName = this.jy(this.gl.Metadata.FolderContentType, this.en, out this._FunctionerrorMessage);
                             this.rZnm3Z(contentTypeName, Pelvera.DocKIT.AllList.Updating.ProcessManagement.ContentTypeSource.Function);
                             this.el = this.ApplyContentType(itemUpdate, contentTypeName, isFolder);
                             // For the Function option, the message is formatted together with the
-                            // function's extra output TEThVZ. As a result el is non-empty even
+                            // function's extra output _FunctionerrorMessage. As a result el is non-empty even
                             // when the apply succeeded, so the alternate path below can still run.
-                            this.el = string.Format(a.y.ajk(), this.el, this.TEThVZ);
+                            this.el = string.Format(a.y.ajk(), this.el, this._FunctionerrorMessage);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.LookupFile:
                             if (this.en != null)
@@ -516,8 +516,8 @@ namespace ListUpdaterEngine
                             this.el = this.ApplyContentType(itemUpdate, this.gl.Metadata.FileContentType, isFolder);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.Function:
-                            this.el = this.ApplyContentType(itemUpdate, this.jy(this.gl.Metadata.FileContentType, this.en, out this.TEThVZ), isFolder);
-                            this.el = string.Format(a.y.ajk(), this.el, this.TEThVZ);
+                            this.el = this.ApplyContentType(itemUpdate, this.jy(this.gl.Metadata.FileContentType, this.en, out this._FunctionerrorMessage), isFolder);
+                            this.el = string.Format(a.y.ajk(), this.el, this._FunctionerrorMessage);
                             break;
                         case Pelvera.DocKIT.Controls.ContentTypeOptions.LookupFile:
                             if (this.en != null)
@@ -733,7 +733,7 @@ namespace ListUpdaterEngine
             this.eg = string.Empty;
             this.ef = a.y.afd();
             Lg3ShZ = string.Empty;
-            this.LzuhVZ = "";
+            this.MetadataValidationMessage = "";
             this.el = "";
             this.en = null;
             this.go = new System.Collections.Generic.List<__n9571a7e38acef1757c493517.__nd840af5e531319a76129f339>();
@@ -798,9 +798,9 @@ namespace ListUpdaterEngine
                         result = this.ooBIY.Select(string.Format(a.y.alt(), Pelvera.Windows.Application.Text.StringFormat.Quotes(key)));
                     }
                 }
-                else if (this.ZLQ3L == a.y.ώ() && this.mEDxvZ != null && this.mEDxvZ.Rows.Count > 0)
+                else if (this.ZLQ3L == a.y.ώ() && this._folderMetadataTable != null && this._folderMetadataTable.Rows.Count > 0)
                 {
-                    result = new DataRow[1] { this.mEDxvZ.Rows[0] };
+                    result = new DataRow[1] { this._folderMetadataTable.Rows[0] };
                 }
             }
             catch (System.Exception ex)

@@ -348,7 +348,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
-						result = a.j.bz(condition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(condition, a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiy()))
 					{
@@ -402,7 +402,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
-						result = a.j.xTt9XZ(condition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(condition, a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiy()))
 					{
@@ -472,7 +472,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
-						result = a.j.bz(combinedCondition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+						result = a.j.bz(combinedCondition, a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiy()))
 					{
@@ -523,7 +523,7 @@ namespace ListUpdaterEngine
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiw()))
 					{
-						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value));
+						result = a.j.xTt9XZ(combinedCondition, a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value));
 					}
 					else if (string.Equals(fileValueSourceType, b.y.aiy()))
 					{
@@ -586,7 +586,7 @@ namespace ListUpdaterEngine
 				}
 				else if (string.Equals(fileValueSourceType, b.y.aiw()))
 				{
-					result = a.qrUBcZ.xufCyZ(webUrl, managedMetadataId, value);
+					result = a.qrUBcZ.GreaterThan(webUrl, managedMetadataId, value);
 				}
 				else if (string.Equals(fileValueSourceType, b.y.aan()))
 				{
@@ -652,7 +652,7 @@ namespace ListUpdaterEngine
 
 			hy = b.y.acc();
 			hz = b.y.acc();
-			LzuhVZ = "";
+			MetadataValidationMessage = "";
 
 			iq = "";
 			it = null;
@@ -742,7 +742,7 @@ namespace ListUpdaterEngine
 		/// <summary>
 		/// Applies all metadata to one stored file in a fixed order: content type, lookups, dates,
 		/// authors, approval, managed metadata, then dependent lists. Each result is merged into
-		/// LzuhVZ, and ubryP records whether any step reported something.
+		/// MetadataValidationMessage, and ubryP records whether any step reported something.
 		/// </summary>
 		private void mg(__n9571a7e38acef1757c493517.__n5b65c8d2f999be42dfda165b spFile, string filePath)
 		{
@@ -805,8 +805,8 @@ namespace ListUpdaterEngine
 				if ((hi) && it != null)
 				{
 					lookupResult = PZzPXZ(spFile, it, out hh, false);
-					LzuhVZ = lf(LzuhVZ, lookupResult);
-					ubryP = ubryP || LzuhVZ != string.Empty;
+					MetadataValidationMessage = lf(MetadataValidationMessage, lookupResult);
+					ubryP = ubryP || MetadataValidationMessage != string.Empty;
 				}
 
 				if (ZLQ3L == b.y.Ћ())
@@ -1000,8 +1000,8 @@ namespace ListUpdaterEngine
 				if (bolManagedMetadataValueMappings == true)
 				{
 					managedMetadataResult = BuildMappedValues(spFile, it, out hh, false);
-					LzuhVZ = lf(LzuhVZ, managedMetadataResult);
-					ubryP = ubryP || LzuhVZ != string.Empty;
+					MetadataValidationMessage = lf(MetadataValidationMessage, managedMetadataResult);
+					ubryP = ubryP || MetadataValidationMessage != string.Empty;
 				}
 				{
 					bool bolManagedDependentListValueMappings = false;
@@ -1021,8 +1021,8 @@ namespace ListUpdaterEngine
 					if (bolManagedDependentListValueMappings && hi && it != null)
 					{
 						dependentListResult = mo(spFile, it, out hh, false);
-						LzuhVZ = lf(LzuhVZ, dependentListResult);
-						ubryP = ubryP || LzuhVZ != string.Empty;
+						MetadataValidationMessage = lf(MetadataValidationMessage, dependentListResult);
+						ubryP = ubryP || MetadataValidationMessage != string.Empty;
 					}
 				}
 			}

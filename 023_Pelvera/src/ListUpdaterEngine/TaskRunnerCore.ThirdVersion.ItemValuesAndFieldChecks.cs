@@ -173,14 +173,14 @@ namespace ListUpdaterEngine
                             if(string.Equals(mapping.Destination, column.ColumnName, StringComparison.InvariantCultureIgnoreCase))
                             {
                                 row[mapping.Source].ToString().Trim();
-                                // ku reports its own problem through TEThVZ. That problem is added
+                                // ku reports its own problem through _FunctionerrorMessage. That problem is added
                                 // to the messages under the destination column name, but the value
                                 // it returned is still used.
-                                mappedValue = ku(column.ColumnName, row, false, out TEThVZ);
+                                mappedValue = ku(column.ColumnName, row, false, out _FunctionerrorMessage);
                                 // Only the first mapping for this destination is used here, unlike
                                 // the loop in BuildMappedValues.
-                                if(string.IsNullOrEmpty(TEThVZ)) break;
-                                messages.Append(u.ait() + mapping.Destination + u.aiu() + TEThVZ);
+                                if(string.IsNullOrEmpty(_FunctionerrorMessage)) break;
+                                messages.Append(u.ait() + mapping.Destination + u.aiu() + _FunctionerrorMessage);
                                 break;
                             }
                         }
@@ -408,7 +408,7 @@ namespace ListUpdaterEngine
         
         /// <summary>
         /// Works out the file created date (YU5yFZ) and modified date (ei) from the configured
-        /// options. Problems go into LzuhVZ through kp, and ubryP is set when any error text has
+        /// options. Problems go into MetadataValidationMessage through kp, and ubryP is set when any error text has
         /// built up.
         /// </summary>
         private void jp(__n9571a7e38acef1757c493517.__n39ffb7a14bf91d51421f087a sourceFile)
@@ -416,7 +416,7 @@ namespace ListUpdaterEngine
             string validationError = "";
             // Validation runs first. Dates are worked out only when it returns an empty string.
             // Otherwise its message is recorded in the else branch at the end.
-            validationError = nZG2jZ(true);
+            validationError = CheckServiceStatusForSystemDate(true);
             bool alternateDateApplied = false;
             if(validationError == "")
             {
@@ -492,10 +492,10 @@ namespace ListUpdaterEngine
                                     YU5yFZ = DateTime.MinValue;
                                     
                                     // Only a parse failure in this branch goes straight into
-                                    // LzuhVZ and ubryP. Errors from the other branches are handled
+                                    // MetadataValidationMessage and ubryP. Errors from the other branches are handled
                                     // only by the alternate-date fallback.
-                                    LzuhVZ = kp(LzuhVZ, createdDateError);
-                                    ubryP = ubryP || (LzuhVZ != string.Empty);
+                                    MetadataValidationMessage = kp(MetadataValidationMessage, createdDateError);
+                                    ubryP = ubryP || (MetadataValidationMessage != string.Empty);
                                 }
                             }
                             break;
@@ -611,8 +611,8 @@ namespace ListUpdaterEngine
                                     modifiedDateError = u.zh() + fl.Metadata.FileModifiedDate + u.akm() + ex.Message + u.vz() + TextUtilities.__nf9f807550aebec68990221df.__n96f397fa6b31703baea07a75(modifiedDateValue);
                                     ei = DateTime.MinValue;
                                     
-                                    LzuhVZ = kp(LzuhVZ, modifiedDateError);
-                                    ubryP = ubryP || (LzuhVZ != string.Empty);
+                                    MetadataValidationMessage = kp(MetadataValidationMessage, modifiedDateError);
+                                    ubryP = ubryP || (MetadataValidationMessage != string.Empty);
                                 }
                             }
                             break;
@@ -671,15 +671,15 @@ namespace ListUpdaterEngine
             else
             {
                 // Reached only when validation fails. alternateDateApplied is still false at this
-                // point, so ubryP is combined with whether LzuhVZ now holds any text.
-                LzuhVZ = kp(LzuhVZ, validationError);
+                // point, so ubryP is combined with whether MetadataValidationMessage now holds any text.
+                MetadataValidationMessage = kp(MetadataValidationMessage, validationError);
                 
                 if(alternateDateApplied)
                 {
                     ubryP = false;
                     return;
                 }
-                ubryP = ubryP || (LzuhVZ != string.Empty);
+                ubryP = ubryP || (MetadataValidationMessage != string.Empty);
             }
         }
     }

@@ -26,18 +26,18 @@ namespace ListUpdaterEngine
             try
             {
                 fm = new List<DataColumn>(); 
-                this.mEDxvZ = new System.Data.DataTable();
+                this._folderMetadataTable = new System.Data.DataTable();
                 this.rNk5c = new System.Data.DataTable();
 
                 dc = null;
 
-                dr = mEDxvZ.NewRow();
+                dr = _folderMetadataTable.NewRow();
 
                 foreach (FolderMetadata folderColumn in fl.FolderMetadataColumns)
                 {
                     dc = new System.Data.DataColumn();
                     dc.ColumnName = folderColumn.ColumnName;
-                    mEDxvZ.Columns.Add(dc);
+                    _folderMetadataTable.Columns.Add(dc);
                     dr[dc.ColumnName] = folderColumn.Value;
 
                 }
@@ -45,7 +45,7 @@ namespace ListUpdaterEngine
                 // no rows.
                 if (fl.FolderMetadataColumns != null && fl.FolderMetadataColumns.Count > 0)
                 {
-                    mEDxvZ.Rows.Add(dr);
+                    _folderMetadataTable.Rows.Add(dr);
                 }
 
 
@@ -63,7 +63,7 @@ namespace ListUpdaterEngine
 
                 }
 
-                foreach (DataColumn dtc in mEDxvZ.Columns)
+                foreach (DataColumn dtc in _folderMetadataTable.Columns)
                 {
                     fm.Add(dtc);
 
@@ -406,10 +406,10 @@ namespace ListUpdaterEngine
                                item.BYp5WZ(), fq.__na125081a0ea7a5c88b26f709(), ex.Message);
                         }
                     // After all items are handled, the collected results are passed to the
-                    // processor, but only when RkN6QZ reports it has any.
-                    if (RkN6QZ != null && RkN6QZ.__ncf41e033f3c781e2bc94b62d())
+                    // processor, but only when _referenceField reports it has any.
+                    if (_referenceField != null && _referenceField.__ncf41e033f3c781e2bc94b62d())
                     {
-                        fp.cr(RkN6QZ);
+                        fp.cr(_referenceField);
                     }
 
                 }

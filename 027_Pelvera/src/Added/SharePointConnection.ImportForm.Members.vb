@@ -38,7 +38,7 @@ Namespace __n9571a7e38acef1757c493517
         End Sub
 
         ''' <summary>The web's lists, each with its base type (1: document library).</summary>
-        Public Function Fi3xsZ() As List(Of SharedItem)
+        Public Function GetLists() As List(Of SharedItem)
             Return _site.Lists.Cast(Of Pelvera.SharePoint.Remoting.SPList)().Select(Function(list) New SharedItem(list, Url)).ToList()
         End Function
 
@@ -79,7 +79,7 @@ Namespace __n9571a7e38acef1757c493517
         End Function
 
         ''' <summary>The list as a folder of the tree (its node's tag).</summary>
-        Public Function TsD6oZ() As __na01460f4534938b7c36e111a
+        Public Function RootFolder() As __na01460f4534938b7c36e111a
             Return New __na01460f4534938b7c36e111a(_library)
         End Function
     End Class
@@ -182,7 +182,7 @@ Namespace AppEnvironmentHost
 
     Partial Public NotInheritable Class GridNativeHelper
         ''' <summary>The painting lock, as ImportForm names it around its Remove all.</summary>
-        Public Shared Sub bFim7Z(ByVal handle As IntPtr)
+        Public Shared Sub LockWindowPainting(ByVal handle As IntPtr)
             Pelvera.DMS.GridView.LockWindowUpdate(handle)
         End Sub
     End Class

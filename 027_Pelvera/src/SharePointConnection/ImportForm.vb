@@ -1008,14 +1008,14 @@ Public Class ImportForm
         DestinationTreeView.Invoke(New ClearNodeNodes(AddressOf node.Nodes.Clear))
         Try
             _web.Dispose()
-            For Each list As __n9571a7e38acef1757c493517.SharedItem In _web.Fi3xsZ()
+            For Each list As __n9571a7e38acef1757c493517.SharedItem In _web.GetLists()
                 Try
                     If list.__n44743630dc4ac83e8f128480() = 1 Then
                         If Not list.oTY9vZ() Then
                             child = New TreeNode(list.RpBinZ())
                             child.ImageKey = UiText.dgm()
                             child.SelectedImageKey = UiText.dgm()
-                            child.Tag = list.TsD6oZ()
+                            child.Tag = list.RootFolder()
                             child.Nodes.Add(Nothing, UiText.dgh(), UiText.dfa(), UiText.dfa())
                             DestinationTreeView.Invoke(New AddNodeTree(AddressOf node.Nodes.Add), child)
                         End If
@@ -1341,7 +1341,7 @@ Public Class ImportForm
             docLibCount = rows.Count
             total_Item = docLibCount
 
-            AppEnvironmentHost.GridNativeHelper.bFim7Z(Me.ItemsToImportGrid.Handle)
+            AppEnvironmentHost.GridNativeHelper.LockWindowPainting(Me.ItemsToImportGrid.Handle)
             ' The grid is unbound before the rows change. RefreshControlStates then sees zero rows
             ' and disables the remove and move buttons; Invoke runs it on the form's thread.
             Me.ItemsToImportGrid.DataSource = Nothing
@@ -1363,7 +1363,7 @@ Public Class ImportForm
         Catch ex As Exception
             Pelvera.Windows.Application.Logging.ErrorLog.ActiveErrorLogWriter.WriteToLog(UiText.dew(), UiText.dfj(), ex.Message)
         Finally
-            AppEnvironmentHost.GridNativeHelper.bFim7Z(System.IntPtr.Zero)
+            AppEnvironmentHost.GridNativeHelper.LockWindowPainting(System.IntPtr.Zero)
             processStatusUpdater.MarqueeStyle = False
             drTbL = Nothing
         End Try

@@ -132,7 +132,7 @@ namespace Pelvera.SPListX.Exporting
                                         Yre5a(file, folderPath, parentPath, jobId);
                                     else if (!string.IsNullOrEmpty(hz.Trim()))
                                     {
-                                        folderName = qEIljZ(file.TqrxlZ(), hz.Trim());
+                                        folderName = qEIljZ(file.GetListItemProperties(), hz.Trim());
                                         folderPath += bg.acq() + folderName;
                                         if (!a.l.dt(folderPath))
                                             a.l.lDpGfZ(folderPath);
@@ -189,10 +189,10 @@ namespace Pelvera.SPListX.Exporting
 
                                 // Closes any metadata writer left from the previous file, so each
                                 // file gets its own metadata output when per-file metadata is on.
-                                if (hw.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                                if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                                 {
-                                    A8vZiZ.Close();
-                                    A8vZiZ = null;
+                                    MetadataFileWriter.Close();
+                                    MetadataFileWriter = null;
                                 }
 
                                 // This version history loop runs for every version type except
@@ -249,7 +249,7 @@ namespace Pelvera.SPListX.Exporting
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||     
                                                               hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                          ql(-1, version.__n75d6f53eed260574c386292f(), version.RHahvZ()))
+                                                          ql(-1, version.__n75d6f53eed260574c386292f(), version.GetCreated()))
                                                     {
                                                         ld = version.__n75d6f53eed260574c386292f().ToString();
                                                         jc = ot(version.__naca6d4e37debfe7d592652fd());
@@ -323,7 +323,7 @@ namespace Pelvera.SPListX.Exporting
                                                             if (permissionTask != null)
                                                                 jh = permissionTask.Result;
 
-                                                            jf += pl(version.zer9I().xmaZdZ(), version.zer9I().TqrxlZ(),
+                                                            jf += pl(version.zer9I().xmaZdZ(), version.zer9I().GetListItemProperties(),
                                                                     version.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(),
                                                                     versionPath, jobId, false, null);
                                                         }
@@ -430,7 +430,7 @@ namespace Pelvera.SPListX.Exporting
 
                                                     if (!string.IsNullOrEmpty(hz.Trim()))
                                                     {
-                                                        string latestFolderName = qEIljZ(file.TqrxlZ(), hz.Trim());
+                                                        string latestFolderName = qEIljZ(file.GetListItemProperties(), hz.Trim());
                                                         // Uses the same rule as the version loop: the folder
                                                         // is rebuilt from the caller's path so it does not
                                                         // nest.
@@ -473,13 +473,13 @@ namespace Pelvera.SPListX.Exporting
                                                     if (permissionTask != null)
                                                         jh = permissionTask.Result;
 
-                                                jf+= pl(file.xmaZdZ(), file.TqrxlZ(),
+                                                jf+= pl(file.xmaZdZ(), file.GetListItemProperties(),
                                                             file.__n90d944290d5a871ef9c998ce(), file.__na125081a0ea7a5c88b26f709(), latestPath, jobId, true, null);
 
-                                                      if (hw.Metadata.CreateMetadataForEachFile && A8vZiZ != null)
+                                                      if (hw.Metadata.CreateMetadataForEachFile && MetadataFileWriter != null)
                                                       {
-                                                        A8vZiZ.Close();
-                                                        A8vZiZ = null;
+                                                        MetadataFileWriter.Close();
+                                                        MetadataFileWriter = null;
                                                       }
                                                 }
                                                 
@@ -759,7 +759,7 @@ namespace Pelvera.SPListX.Exporting
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.SpecificDateVersions ||    
                                                    hw.FileOptions.VersionType == Pelvera.SPListX.Exporting.Model.FileOptions.ExportVersionType.MajorVersions) &&
 
-                                                ql(-1, version.__n75d6f53eed260574c386292f(), version.RHahvZ()))
+                                                ql(-1, version.__n75d6f53eed260574c386292f(), version.GetCreated()))
                                             {
 
                                                 isSkipped = false;
@@ -785,8 +785,8 @@ namespace Pelvera.SPListX.Exporting
 
 
 
-                                            if (A8vZiZ != null)
-                                                ku = A8vZiZ.FileName;
+                                            if (MetadataFileWriter != null)
+                                                ku = MetadataFileWriter.FileName;
                                             else
                                                 ku = hw.Metadata.MetadataFileExportPath;
                                            
@@ -894,11 +894,11 @@ namespace Pelvera.SPListX.Exporting
                                         jh = permissionTask.Result;
 
 
-                                    jf += pl(item.xmaZdZ(), item.TqrxlZ(),
+                                    jf += pl(item.xmaZdZ(), item.GetListItemProperties(),
                                             item.__n90d944290d5a871ef9c998ce(), item.__na125081a0ea7a5c88b26f709(), exportedPath, jobId, true, item);
 
-                                    if (A8vZiZ != null)
-                                        ku = A8vZiZ.FileName;
+                                    if (MetadataFileWriter != null)
+                                        ku = MetadataFileWriter.FileName;
                                     else
                                         ku = hw.Metadata.MetadataFileExportPath;
 

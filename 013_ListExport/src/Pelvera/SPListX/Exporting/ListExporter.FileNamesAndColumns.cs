@@ -35,23 +35,23 @@ namespace Pelvera.SPListX.Exporting
 					// parent object, not from the item, so versions of one file share the same
 					// base name.
 					if (version != null &&
-						version.zer9I().TqrxlZ()[be.aan()] != null)
+						version.zer9I().GetListItemProperties()[be.aan()] != null)
 					{
 						// When the property equals the compared marker, the base name is taken
 						// from a property value instead of from the object's own name. The
 						// extension is always stripped here and must be added back by the caller.
-						if (version.zer9I().TqrxlZ()[be.aan()].ToString().Equals(be.akh()))
+						if (version.zer9I().GetListItemProperties()[be.aan()].ToString().Equals(be.akh()))
 						{
-							configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(version.zer9I().TqrxlZ()[be.aki()].ToString()));
+							configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(version.zer9I().GetListItemProperties()[be.aki()].ToString()));
 						}
 						else
 						{
 							configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(version.zer9I().RpBinZ()));
 						}
 					}
-					else if (item.TqrxlZ()[be.aan()] != null && item.TqrxlZ()[be.aan()].ToString().Equals(be.akh()))
+					else if (item.GetListItemProperties()[be.aan()] != null && item.GetListItemProperties()[be.aan()].ToString().Equals(be.akh()))
 					{
-						configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(item.TqrxlZ()[be.aki()].ToString()));
+						configOutFname = configOutFname.Replace(be.ahn(), Path.GetFileNameWithoutExtension(item.GetListItemProperties()[be.aki()].ToString()));
 					}
 					else
 					{
@@ -107,10 +107,10 @@ namespace Pelvera.SPListX.Exporting
 					// The indexer result is converted with ToString without a null check. A
 					// missing property throws, and the catch below then returns whatever was built
 					// so far.
-					strValue = strValue.Replace(be.ake(), item.TqrxlZ()[be.ze()].ToString());
+					strValue = strValue.Replace(be.ake(), item.GetListItemProperties()[be.ze()].ToString());
 					strValue = strValue.Replace(be.akf(), item.__n4c7869d08b6753c8fb8f4e0c().ToString());
 					strValue = strValue.Replace(be.ahn(), Path.GetFileNameWithoutExtension(fileName));
-					strValue = strValue.Replace(be.aho(), item.TqrxlZ()[be.adj()].ToString());
+					strValue = strValue.Replace(be.aho(), item.GetListItemProperties()[be.adj()].ToString());
 
 					// The folder placeholder is resolved only when it is present, because the Url
 					// parsing is not needed otherwise. Only the last segment of the item's parent
@@ -183,13 +183,13 @@ namespace Pelvera.SPListX.Exporting
 					// Prefers the first property when it is present and otherwise falls back to
 					// the second. The fallback is read without a presence check and throws if that
 					// property is also missing.
-					if (item.TqrxlZ().Contains(be.ayz()))
+					if (item.GetListItemProperties().Contains(be.ayz()))
 					{
-						strValue = strValue.Replace(be.bbc(), item.TqrxlZ()[be.ayz()].ToString());
+						strValue = strValue.Replace(be.bbc(), item.GetListItemProperties()[be.ayz()].ToString());
 					}
 					else
 					{
-						strValue = strValue.Replace(be.bbc(), item.TqrxlZ()[be.Ћ()].ToString());
+						strValue = strValue.Replace(be.bbc(), item.GetListItemProperties()[be.Ћ()].ToString());
 					}
 
 					// Cleans only the finished string, so path separators coming from any
@@ -346,7 +346,7 @@ namespace Pelvera.SPListX.Exporting
 						dy = ge.ToString();
 
 						createdDate = streamVersionExport.zer9I().__n0fc594b1c5bd7c30c6eac959();
-						modifiedDate = streamVersionExport.RHahvZ();
+						modifiedDate = streamVersionExport.GetCreated();
 						try
 						{
 							Lrplb();
@@ -722,44 +722,44 @@ namespace Pelvera.SPListX.Exporting
 		/// </summary>
 		private void CreateExportColumns(__n9571a7e38acef1757c493517.__n91f896a55e0fb7e0201555a4 item)
 		{
-			if (A8vZiZ != null && A8vZiZ.vf8GbZ)
+			if (MetadataFileWriter != null && MetadataFileWriter.vf8GbZ)
 			{
 				try
 				{
-					A8vZiZ.AlternateHeaders = hc.AlternateHeaders;
+					MetadataFileWriter.AlternateHeaders = hc.AlternateHeaders;
 
 					// Create the base data columns.
-					hh = A8vZiZ.SA5KrZ(be.ahf(), be.adm(), true);
+					hh = MetadataFileWriter.SA5KrZ(be.ahf(), be.adm(), true);
 					// The third argument is true only for the base columns. The later optional
 					// columns pass false.
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() == 1)
 					{
-						hj = A8vZiZ.SA5KrZ(be.Ђ(), be.adm(), true);
+						hj = MetadataFileWriter.SA5KrZ(be.Ђ(), be.adm(), true);
 					}
 					if (item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						h0iKuZ = A8vZiZ.SA5KrZ(be.azy(), be.adm(), false);
-						hm = A8vZiZ.SA5KrZ(be.aab(), be.adm(), false);
+						h0iKuZ = MetadataFileWriter.SA5KrZ(be.azy(), be.adm(), false);
+						hm = MetadataFileWriter.SA5KrZ(be.aab(), be.adm(), false);
 					}
 					if (hc.FileOptions.ExportPhysicalFile && item.__n44743630dc4ac83e8f128480() != 1)
 					{
-						hl = A8vZiZ.SA5KrZ(be.azz(), be.adm(), false);
+						hl = MetadataFileWriter.SA5KrZ(be.azz(), be.adm(), false);
 					}
-					hk = A8vZiZ.SA5KrZ(be.baa(), be.adm(), false);
+					hk = MetadataFileWriter.SA5KrZ(be.baa(), be.adm(), false);
 
 					// Create the permission columns.
 					if (hc.PermissionOptions.ExportPermission && ppyWz.__n3bb7b983834f2523ff7a01f9())
 					{
-						hi = A8vZiZ.SA5KrZ(be.ayx(), be.adm(), false);
+						hi = MetadataFileWriter.SA5KrZ(be.ayx(), be.adm(), false);
 
 						if (hc.PermissionOptions.CreateInheritedColumn)
 						{
-							E9JvAZ = A8vZiZ.SA5KrZ(be.ayy(), be.adm(), false);
+							E9JvAZ = MetadataFileWriter.SA5KrZ(be.ayy(), be.adm(), false);
 						}
 					}
 
 					// Create the metadata columns.
-					A8vZiZ.B9bLt(ColumnSet.bns.GetEnumerator());
+					MetadataFileWriter.B9bLt(ColumnSet.bns.GetEnumerator());
 				}
 				catch (ApplicationException appEx)
 				{
@@ -867,13 +867,13 @@ namespace Pelvera.SPListX.Exporting
 
 			try
 			{
-				if (item.TqrxlZ().Contains(be.ayz()))
+				if (item.GetListItemProperties().Contains(be.ayz()))
 				{
-					userFileFolderRelativePath = item.TqrxlZ()[be.ayz()].ToString();
+					userFileFolderRelativePath = item.GetListItemProperties()[be.ayz()].ToString();
 				}
-				else if (item.TqrxlZ().Contains(be.Ћ()))
+				else if (item.GetListItemProperties().Contains(be.Ћ()))
 				{
-					userFileFolderRelativePath = item.TqrxlZ()[be.Ћ()].ToString();
+					userFileFolderRelativePath = item.GetListItemProperties()[be.Ћ()].ToString();
 				}
 				else if (item.__n90d944290d5a871ef9c998ce().Contains(be.azt()))
 				{
@@ -1097,11 +1097,11 @@ namespace Pelvera.SPListX.Exporting
 						dValue = mq(dValue);
 					}
 
-					A8vZiZ.ButXn(dValue.ToString());
+					MetadataFileWriter.ButXn(dValue.ToString());
 				}
 				else if (string.Equals(columnData.fPbqP, be.azk()))
 				{
-					A8vZiZ.ButXn(mb(columnScope.yo, columnData.tc.ToString()));
+					MetadataFileWriter.ButXn(mb(columnScope.yo, columnData.tc.ToString()));
 				}
 				else if (string.Equals(columnData.fPbqP, be.azl()))
 				{
@@ -1117,7 +1117,7 @@ namespace Pelvera.SPListX.Exporting
 						currencySymbol = columnCulture.NumberFormat.CurrencySymbol;
 					}
 
-					A8vZiZ.ButXn(currencySymbol + be.Ь() + columnData.tc.ToString());
+					MetadataFileWriter.ButXn(currencySymbol + be.Ь() + columnData.tc.ToString());
 				}
 				else if (string.Equals(columnData.fPbqP, be.anf()))
 				{
@@ -1131,11 +1131,11 @@ namespace Pelvera.SPListX.Exporting
 					// If the conversion reports an error, the raw value is written instead.
 					if (string.IsNullOrEmpty(error))
 					{
-						A8vZiZ.ButXn(returnValue);
+						MetadataFileWriter.ButXn(returnValue);
 					}
 					else
 					{
-						A8vZiZ.ButXn(columnData.tc.ToString());
+						MetadataFileWriter.ButXn(columnData.tc.ToString());
 					}
 				}
 				else if (string.Equals(columnData.fPbqP, be.қ()))
@@ -1149,11 +1149,11 @@ namespace Pelvera.SPListX.Exporting
 
 						percentageValue *= 100;
 
-						A8vZiZ.ButXn(string.Format(be.azn(), percentageValue.ToString()));
+						MetadataFileWriter.ButXn(string.Format(be.azn(), percentageValue.ToString()));
 					}
 					else
 					{
-						A8vZiZ.ButXn(columnData.tc.ToString());
+						MetadataFileWriter.ButXn(columnData.tc.ToString());
 					}
 				}
 
@@ -1161,7 +1161,7 @@ namespace Pelvera.SPListX.Exporting
 
 				else
 				{
-					A8vZiZ.ButXn(columnData.tc.ToString());
+					MetadataFileWriter.ButXn(columnData.tc.ToString());
 				}
 			}
 			catch (Exception ex)

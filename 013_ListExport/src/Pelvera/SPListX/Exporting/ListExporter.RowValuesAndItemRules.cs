@@ -116,7 +116,7 @@ namespace Pelvera.SPListX.Exporting
                                     columnName = column.d6vDpZ();
                                     // Convert.ToString turns a missing or null field into an empty
                                     // string, which the branches below store as DBNull.
-                                    value = System.Convert.ToString(item.TqrxlZ()[columnName]);
+                                    value = System.Convert.ToString(item.GetListItemProperties()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
                                         // The text is read as UTC and kept in UTC. Then the offset
@@ -263,7 +263,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
                                 {
                                     columnName = column.d6vDpZ();
-                                    value = System.Convert.ToString(folder.TqrxlZ()[columnName]);
+                                    value = System.Convert.ToString(folder.GetListItemProperties()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
@@ -391,7 +391,7 @@ namespace Pelvera.SPListX.Exporting
                                 if (string.Equals(field.DisplayName, column.ytPx1Z(), StringComparison.InvariantCultureIgnoreCase) && column.d6vDpZ() != bg.г())
                                 {
                                     columnName = column.d6vDpZ();
-                                    value = System.Convert.ToString(file.TqrxlZ()[columnName]);
+                                    value = System.Convert.ToString(file.GetListItemProperties()[columnName]);
                                     if (column.__nb0abfb095c5eae6afe17cf63() == bg.alj())
                                     {
                                         if (!string.IsNullOrEmpty(value) && System.DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal | DateTimeStyles.AssumeUniversal, out parsedDate))
@@ -700,7 +700,7 @@ namespace Pelvera.SPListX.Exporting
                 if (hw.ListRuleSettings.ApplyExportCondition && hw.MetadataRules.Count > 0)
                 {
                     pXiaR();
-                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.TsD6oZ().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.TsD6oZ().__n8656618e6938e81df7f94dcc(), list.TsD6oZ().__n8656618e6938e81df7f94dcc(), listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
+                    nr(System.DateTime.Now, System.DateTime.Now, 1, list.BYp5WZ(), list.RootFolder().__na9ab47c819acd40444456dc7(), y0wycZ, hc, hb, list.RootFolder().__n8656618e6938e81df7f94dcc(), list.RootFolder().__n8656618e6938e81df7f94dcc(), listBaseType, listTemplateId, false, gw, gz, gy, oAwdGZ, gx, hOgfZZ, bg.aps());
                     var error = string.Empty;
                     MetadataRuleValidationResult result = nt(out error, he, null);
                     if (result == MetadataRuleValidationResult.Satisfied && hw.ListRuleSettings.ExportIfRuleSatisfied)
@@ -1001,9 +1001,9 @@ namespace Pelvera.SPListX.Exporting
                 {
                     listTemplateId = list.__nc70b9b68fafe49b265fd7b7b().ToString();
                     listBaseType = list.__n44743630dc4ac83e8f128480().ToString();
-                    oAwdGZ = list.TsD6oZ().RelativeUrl;
+                    oAwdGZ = list.RootFolder().RelativeUrl;
                     gy = list.BYp5WZ();
-                    gw = list.TsD6oZ().RelativeUrl;
+                    gw = list.RootFolder().RelativeUrl;
                     hOgfZZ = string.Empty;
                     gx = string.Empty;
                 }

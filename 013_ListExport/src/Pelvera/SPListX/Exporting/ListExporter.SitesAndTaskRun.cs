@@ -45,9 +45,9 @@ namespace Pelvera.SPListX.Exporting
                     if (!string.IsNullOrEmpty(exportCondition))
                         webs = sites.__n8a6a254d3c7a65a15dbc8b2c(exportCondition);
                     else
-                        webs = sites.Fi3xsZ();
+                        webs = sites.GetLists();
                 }
-                else webs = sites.Fi3xsZ();
+                else webs = sites.GetLists();
                 // When the condition selects no sites, nothing is exported and None is returned.
                 if (webs.Count > 0)
                 {
@@ -81,7 +81,7 @@ namespace Pelvera.SPListX.Exporting
                                 nn(hw.FolderMetadataRules);
                                 no(hw.ItemMetadataRules);
                                 iq = string.Empty;
-                                jwXnRZ();
+                                PrepareCustomMetadataRuleTableStructure();
                                 CwoPMZ(listInfo, ref ColumnSet, true);
                                 KSsPu = listInfo.__na125081a0ea7a5c88b26f709();
                                 currentUrl = listInfo.__na125081a0ea7a5c88b26f709();
@@ -636,7 +636,7 @@ namespace Pelvera.SPListX.Exporting
         {
             try
             {
-                if (A8vZiZ != null)
+                if (MetadataFileWriter != null)
                 {
                     // isClosed lets the finally block know that closing failed, so the status
                     // steps still run.
@@ -646,8 +646,8 @@ namespace Pelvera.SPListX.Exporting
                         writtenFileName = "";
                         li = new List<ListViewInformation>();
                         M4gJ8 = new List<string>();
-                        A8vZiZ.Close();
-                        A8vZiZ = null;
+                        MetadataFileWriter.Close();
+                        MetadataFileWriter = null;
                         jk = null;
                         if (hx != null)
                         {
@@ -799,7 +799,7 @@ namespace Pelvera.SPListX.Exporting
             try
             {
                 kc = true;
-                C2TRfZ.__nb06bdf2b71adef520bb5f375(false);
+                _eventSource.__nb06bdf2b71adef520bb5f375(false);
             }
             catch (Exception ex)
             {
